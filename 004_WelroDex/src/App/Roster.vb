@@ -1,0 +1,40 @@
+Imports SolriNia.Core
+Imports WelroDex
+Imports System.Xml.Serialization
+Namespace App
+ Partial Module RosterHelpers
+Partial Public Class AutoSaveImageAPI1
+    Public Rosterv1_0 As Roster
+    ''' <summary>
+    ''' Keep this empty public constructor: XML serialization needs a parameterless constructor to
+    ''' create the object before filling its public fields.
+    ''' </summary>
+    Public Sub New()
+
+    End Sub
+    Public Sub New(ByVal Rosterv1_0 As Roster)
+        Me.Rosterv1_0 = Rosterv1_0
+    End Sub
+End Class
+Public Class RosterEntry
+    Public Label As String
+    Public Roster As clRoster
+    Public Availability As clAvailability
+    Public Staff As clStaff
+    ''' <summary>
+    ''' Leaves all four fields Nothing until assigned.
+    ''' </summary>
+    Public Sub New()
+
+    End Sub
+    Public Sub New(ByVal entryLabel As String, ByVal entryRoster As clRoster, ByVal entryAvailability As clAvailability, ByVal entryStaff As clStaff)
+        Label = entryLabel
+        Roster = entryRoster
+        Availability = entryAvailability
+        Staff = entryStaff
+    End Sub
+
+End Class
+Public Delegate Sub DateSelectedHandler(ByVal DayText As String, ByVal DateText As String)
+End Module
+End Namespace

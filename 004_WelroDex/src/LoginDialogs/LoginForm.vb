@@ -1,0 +1,42 @@
+Imports WelroDex.NewLook.Colours
+
+Namespace LoginDialogs
+Class LoginForm
+
+    Private Sub LoginForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Toggling TopMost on then off raises the dialog above other windows once, without pinning
+        ' it on top afterwards.
+        Me.TopMost = True
+        Me.TopMost = False
+    End Sub
+
+    Public Sub ApplyRebrandTheme()
+        Me.BackColor = modNewLookColours.REBRAND_BG
+        Me.NewLabel3.BackColor = modNewLookColours.REBRAND_BG
+        Me.NewLabel3.ForeColor = modNewLookColours.REBRAND_FG
+        Me.NewlblUsername.BackColor = modNewLookColours.REBRAND_BG
+        Me.NewlblUsername.ForeColor = modNewLookColours.REBRAND_FG
+        Me.ncoUsername.BackColor = modNewLookColours.REBRAND_BG
+        Me.ncoUsername.ForeColor = modNewLookColours.REBRAND_FG
+        Me.ntbPassword.BackColor = modNewLookColours.REBRAND_BG
+        Me.ntbPassword.ForeColor = modNewLookColours.REBRAND_FG
+        ' Outside dark mode the checkbox keeps its designer colours, both Transparent.
+        If WelroDex._comodMain.UseRebrandDarkMode() Then
+            Me.nckTSAuthAuth.BackColor = modNewLookColours.REBRAND_BG
+            Me.nckTSAuthAuth.ForeColor = modNewLookColours.REBRAND_FG
+        End If
+    End Sub
+
+#Region " New Theme "
+
+    ''' <summary>
+    ''' Colours are applied on Shown, after Load, so they replace the designer's white background.
+    ''' </summary>
+    Private Sub LoginForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        Me.ApplyRebrandTheme()
+    End Sub
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace PayrollMapping
+Partial Class AccrualMappingForm
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace

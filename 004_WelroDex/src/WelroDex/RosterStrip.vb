@@ -1,0 +1,81 @@
+Imports C1.Win.C1FlexGrid
+Imports WelroDex.modEnums
+
+Namespace WelroDex
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class RosterStrip
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+
+        ' Managed components are released only on an explicit Dispose call; on the finalizer path
+        ' disposing is False and other managed objects must not be touched.
+        If disposing Then
+            ' The components container may never have been created, so it is checked before use to
+            ' avoid a NullReferenceException.
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        ' The base class must run on both paths so the control's window handle is still released.
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+
+    Friend WithEvents tsmiFromPatientUntilRequired As System.Windows.Forms.ToolStripMenuItem
+
+
+
+    Public mBlocks As clBlocks
+    Private mbDeptVisible() As Boolean
+    Private mbRoleVisible() As Boolean
+    Private mcolRoleText() As Color
+    Private mcolRoleFill() As Color
+    Private mcolDeptText() As Color
+    Private mcolDeptFill() As Color
+    Private mcolNormText As Color
+    Private mcolNormFill As Color
+    Private mcolInvalidText As Color
+    Private mcolInvalidFill As Color
+    Private mClockMarks() As ClockMark
+    Private msActionText As String
+    Private msDeptForNewSplits As String
+
+    Private VisibleRolesAndDepartments As List(Of String)
+
+    Private msSoleDepartment As String
+    Private msDefaultDepartment As String
+
+    Private mcbReadLastInsertIntoMinutes As System.Func(Of Integer)
+    Private mcbSaveLastInsertIntoMinutes As System.Action(Of Integer)
+
+    Private mbIsAltRow As Boolean
+
+    ''' <summary>
+    ''' Raising any of these events with no handler attached does nothing, so the control works
+    ''' without subscribers.
+    ''' </summary>
+    Public Event SelectionChanged As SelectionChangedEventHandler
+    Public Event ActionClicked As ActionClickedEventHandler
+    Public Event ManualEntry As ManualEntryEventHandler
+    Public Event InsertRow As InsertRowEventHandler
+    Public Event CopyAcrossRosterClicked As CopyAcrossRosterClickedEventHandler
+    Public Event BackupRosterStrip As BackupRosterStripEventHandler
+
+    Public Event Refer_MouseMove As Refer_MouseMoveEventHandler
+    Public Event Refer_MouseUp As Refer_MouseUpEventHandler
+    Public Event Refer_MouseDown As Refer_MouseDownEventHandler
+
+    Public ForceSmallFont As Boolean
+
+    Public SplitEndType As enmSplitEnds
+
+    Public mbRosterByEmployeeView As Boolean
+
+
+End Class
+
+End Namespace

@@ -1,0 +1,115 @@
+Imports SolriNia
+Imports ObsaTo
+Imports System.Windows.Forms
+Imports System.Drawing
+Imports System.Math
+Imports C1.Win.C1Chart
+Imports System.Collections.Generic
+
+Namespace WelroDex
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class RosterStripAPIv1_0
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Disposing is True only on an explicit Dispose call, and owned components are released
+        ' only then, because other managed objects must not be touched on the finalizer path.
+        If disposing Then
+            ' The components container can be Nothing, so it is tested before Dispose is called on
+            ' it.
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        ' The base call runs whether or not disposing is True, so the control's own resources are
+        ' released either way.
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents tipMain As System.Windows.Forms.ToolTip
+    ''' <summary>
+    ''' Because these are declared WithEvents, their clicks can be handled with Handles clauses in
+    ''' other parts of the class.
+    ''' </summary>
+    Friend WithEvents mnuRightClick As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tsmiCut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiFromPatientUntilClose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiFromPatientUntilRequired As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tstbCustom As System.Windows.Forms.ToolStripSeparator
+
+#Region "Declarations"
+
+    Private mBlocks As clBlocks
+
+    '  represents the lists that can be searched to locate right clicks etc 
+
+    'below,the booleans tracking whether to show the role or not are no
+    'longer terribly important. all the lines are drawn since the
+    'implementation of "suppress all lines
+    Private mbDeptVisible() As Boolean
+    Private mbRoleVisible() As Boolean
+    Private mcolRoleText() As Color
+    Private mcolRoleFill() As Color
+    Private mcolDeptText() As Color
+    Private mcolDeptFill() As Color
+    Private mcolNormText As Color
+    Private mcolNormFill As Color
+    Private mcolInvalidText As Color
+    Private mcolInvalidFill As Color
+
+    Private mClockMarks() As ClockMark
+    Private msActionText As String
+
+    'this holds the department that new splits for the current departments go into
+    Private msDeptForNewSplits As String
+    Private msSoleDepartment As String   'holds the only visible department that can be clocked in to
+    Private msDefaultDepartment As String 'holds the "primary" department of the clock
+    ''' <summary>
+    ''' The read and save callbacks are Nothing until assigned, so each must be checked before it is
+    ''' invoked.
+    ''' </summary>
+    Private mcbReadLastInsertIntoMinutes As Func(Of Int32)
+    Private mcbSaveLastInsertIntoMinutes As Action(Of Int32)
+
+#End Region
+#Region "Variables"
+
+    Private VisibleRolesAndDepartments As List(Of String)
+
+    Private mbIsAltRow As Boolean
+
+#End Region
+#Region "Events"
+
+    ''' <summary>
+    ''' RaiseEvent on any of these does nothing when no handler is attached, so the control works
+    ''' without a host listening.
+    ''' </summary>
+    Public Event SelectionChanged As SelectionChangedEventHandler
+    Public Event ActionClicked As ActionClickedEventHandler
+    Public Event ManualEntry As ManualEntryEventHandler 'pass the text in
+    Public Event InsertRow As InsertRowEventHandler
+    Public Event CopyAcrossRosterClicked As CopyAcrossRosterClickedEventHandler
+    Public Event BackupRosterStrip As BackupRosterStripEventHandler
+    Public Event Refer_MouseMove As Refer_MouseMoveEventHandler
+    Public Event Refer_MouseUp As Refer_MouseUpEventHandler
+    Public Event Refer_MouseDown As Refer_MouseDownEventHandler
+    Public Event GetNewShiftRef As GetNewShiftRefEventHandler
+#End Region
+
+    Public ForceSmallFont As Boolean
+    Public SplitEndType As enmSplitEnds
+
+
+    Public mbRosterByEmployeeView As Boolean
+
+    Public ShiftRef As SolriNia.Core.Shift  'when the render is used, can be used to store reference to prior, after or shift being displayed. 
+
+End Class
+End Namespace

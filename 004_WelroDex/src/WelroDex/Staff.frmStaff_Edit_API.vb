@@ -1,0 +1,277 @@
+Imports WelroDex.Staff_OnBoarding
+Imports WelroDex.Staff_OnBoarding.OnBoardingConfig
+Imports ObsaTo.Core.EmployeeMgt
+Imports WelroDex.Cloud.Session
+Imports ObsaTo
+Imports ObsaTo.Core
+Imports WelroDex.Utilities
+Imports WelroDex.Staff
+Imports WelroDex.PivotCalculateEngine.PivotEngine
+Imports WelroDex.Staff_OnBoarding.OnBoardingStaffInfo
+Imports OnBoardingSupport
+Imports MailServices
+Imports MessageDialogs
+Imports Helpers2
+
+
+Namespace WelroDex
+Partial Public Class frmStaffEdit_API
+	Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Returns FullTime when nothing is selected or the selected text matches no case. The match is
+    ''' on exact item text.
+    ''' </summary>
+    Private Function GetFlareEmploymentBasis() As FlareEmploymentBasis
+
+        If cbFlareStatus.SelectedIndex = -1 Then
+            Return FlareEmploymentBasis.FullTime
+        End If
+
+        Select Case cbFlareStatus.SelectedItem
+            Case "Casual"
+                Return FlareEmploymentBasis.Casual
+
+            Case "Fixed term"
+                Return FlareEmploymentBasis.FixedTerm
+
+            Case "Commission only"
+                Return FlareEmploymentBasis.CommissionOnly
+
+            Case "Superannuation Income Stream"
+                Return FlareEmploymentBasis.SuperIncomeStream
+
+            Case "Part time"
+                Return FlareEmploymentBasis.PartTime
+
+            Case "Labour Hire"
+                Return FlareEmploymentBasis.LabourHire
+
+            Case "Volunteer"
+                Return FlareEmploymentBasis.Volunteer
+
+            Case "Fixed Term Part Time"
+                Return FlareEmploymentBasis.FixedTermPartTime
+
+            Case ResolveControlIndex(268694)
+                Return FlareEmploymentBasis.Contractor
+
+            Case Else
+                Return FlareEmploymentBasis.FullTime
+
+        End Select
+
+    End Function
+
+		Public Function SaveOnboarding() As Boolean
+
+			Dim ThisOnboarding As OnBoardingConfig
+			Dim StaffMember As OnBoardingStaffInfo
+			Dim result As Boolean
+
+			Dim WsiteCode As String
+			Dim sEmail As String
+			Dim sQuestion As String
+			Dim bDoNotSendToPayroll As Boolean
+			Dim AddEmailTo As String
+
+			Dim EmailAttachmentFiles As List(Of String)
+			Dim EmailBody As String
+			Dim EmailSubject As String
+			Dim wsiteContact As String
+			Dim frmPreview As frmOnboardingEmailPreview
+
+			result = True
+
+			' Staff whose list item already has a code are treated as existing, so onboarding is
+			' skipped and True is returned without saving anything.
+			If GetStaffListItemCode(mOrig) <> "" Then
+				Return True
+			End If
+
+			Try
+
+				bDoNotSendToPayroll = False
+
+				' With no store selected, the session username is used as the site code.
+				WsiteCode = CStr(If(CType(GetCboStore(Me), uctSortedCombo).SelectedKey IsNot Nothing, CType(GetCboStore(Me), uctSortedCombo).SelectedKey, modSession.Username))
+
+				ThisOnboarding = SportalHelpers.LoadOnBoardingConfig(WsiteCode)
+
+				If ThisOnboarding Is Nothing Then
+					MessageBoxCompat.ShowMessage(Me, CStr(ResolveControlIndex(424240)), MsgBoxStyle.OkOnly, Nothing)
+					Return False
+				End If
+
+				' The lower-cased, trimmed email is used for validation and lookup, but the raw
+				' box text is what gets stored.
+				sEmail = Trim(txtEmail.Text.ToLower())
+
+				If sEmail = "" Then
+					MessageBoxCompat.ShowMessage(Me, CStr(ResolveControlIndex(424382)), MsgBoxStyle.OkOnly, Nothing)
+					Return False
+				End If
+
+				If Not ValidateOnboardingValue(sEmail) Then
+					MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(424558), MsgBoxStyle.Critical, StringTable.StringTable.GetMessageText(424738))
+					Return False
+				End If
+
+				' An existing onboarding record with the same email is reused. Otherwise a new
+				' Pending record gets a generated pin code.
+				StaffMember = CType(ApplyOnboardingUpdate(WsiteCode, SportalHelpers.StaffLookupMode.ByEmail, sEmail, True), OnBoardingStaffInfo)
+
+				If StaffMember Is Nothing Then
+					StaffMember = New OnBoardingStaffInfo
+					SetPinCode(StaffMember, SportalHelpers.GenerateUniqueCode(True))
+					StaffMember.OnBoardingStatus = OnBoardingStaffInfo.eOnboardingStatus.Pending
+					SetNonPayrollStaff(StaffMember, mbIsNonPayroll)
+
+					' Only non-payroll staff are asked whether to hold the record back from
+					' payroll. Everyone else gets False.
+					If mbIsNonPayroll Then
+						sQuestion = StringTable.StringTable.GetMessageText(424770)
+						sQuestion &= StringTable.StringTable.GetMessageText(424904)
+						sQuestion &= CStr(ResolveControlIndex(425064))
+						bDoNotSendToPayroll = MessageBoxCompat.ShowMessage(Me, sQuestion, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, ResolveControlIndex(425192)) = DialogResult.Yes
+					End If
+
+					' The payroll flag is set only on new records, so a reused record keeps its
+					' stored value.
+					SetDoNotSendToPayroll(StaffMember, bDoNotSendToPayroll)
+				End If
+
+				With StaffMember
+					.SiteCode = WsiteCode
+					SetExternalPayrollCode(StaffMember, GetTxtPayrollCode(Me).Text)
+					SetDisplayName(StaffMember, GetTxtDisplayName(Me).Text)
+					.MobileNumber = NormalizeNumber(CStr(GetTxtMobile(Me).Text))
+
+					.EmployeeEmail = txtEmail.Text
+					.EmployeeFirstName = txtFirstName.Text
+					.EmployeeSurname = txtSurname.Text
+
+					' Index 0 is treated as no selection and stored as an empty department. The
+					' pay group below follows the same rule.
+					If cboDepartment.SelectedIndex <= 0 Then
+						.DefaultDepartment = ""
+					Else
+						.DefaultDepartment = cboDepartment.SelectedItem.ToString()
+					End If
+
+					If GetCboPayGroup(Me).SelectedIndex <= 0 Then
+						SetPayGroup(StaffMember, "")
+					Else
+						SetPayGroup(StaffMember, CType(GetCboPayGroup(Me), ComboBox).SelectedItem.ToString())
+					End If
+
+					If dteStart.Text = "" Then
+						.EmploymentStartDate = Nothing
+					Else
+						.EmploymentStartDate = StringToDate(dteStart.Value)
+					End If
+
+					If dteDOB.Text = "" Then
+						.DOBDate = Nothing
+					Else
+						.DOBDate = StringToDate(dteDOB.Text)
+					End If
+
+					' With no gender selected, the record keeps whatever gender it already had.
+					If cmbgender.SelectedIndex >= 0 Then
+						.EmployeeGender = cmbgender.SelectedItem.ToString()
+					End If
+
+					' Next-of-kin fields are written only when the site configuration collects
+					' them.
+					If CollectsNextOfKin(SportalHelpers.LoadOnBoardingConfig(WsiteCode)) Then
+						Dim NextOfKin As OnBoardingConfig.OnBoardingContactInfo = CType(GetNextOfKinContact(StaffMember), OnBoardingConfig.OnBoardingContactInfo)
+						SetContactAddress(NextOfKin, txtEmpContactAddress.Text)
+						NextOfKin.ContactEmail = CType(GetContactEmailTextBox(Me), TextBox).Text
+						NextOfKin.ContactMobile = txtEmpContactMobile.Text
+						SetContactName(NextOfKin, GetContactNameTextBox(Me).Text)
+						SetContactPhoneNumber(NextOfKin, txtEmpContactPhNumber.Text)
+						NextOfKin.ContactRelationship = txtempContactRelationship.Text
+					End If
+				End With
+
+				' The record is saved before the preview so it exists as Pending even when the
+				' preview is not confirmed.
+				ApplyStaffUpdate(GetPinCode(StaffMember), StaffMember, OnBoardingConfig.eUpdateactions.Save)
+
+				' Only Pending records get a welcome email; a record found by email in any other
+				' status is updated but not emailed again.
+				If StaffMember.OnBoardingStatus = OnBoardingStaffInfo.eOnboardingStatus.Pending Then
+
+					AddEmailTo = ""
+
+					If GetForgotEmail(_comodFiles.Access) <> "" Then
+						AddEmailTo = CStr(GetForgotEmail(_comodFiles.Access))
+					End If
+
+					For iSiteIndex As Integer = 0 To ThisOnboarding.Site_Contacts.Count - 1
+						wsiteContact = CStr(GetContactEmail(ThisOnboarding.Site_Contacts(iSiteIndex)))
+
+						' The lower-cased, trimmed containment check stops a site contact from
+						' being added twice to the copy list, including when it matches the
+						' forgot-password address.
+						If Not AddEmailTo.ToLower().Trim().Contains(Trim(wsiteContact.ToLower())) Then
+							If AddEmailTo <> "" Then
+								AddEmailTo = AddEmailTo & CStr(ResolveControlIndex(425256)) & wsiteContact
+							Else
+								AddEmailTo = wsiteContact
+							End If
+						End If
+					Next
+
+					EmailBody = OnboardingEmailHelper.BuildWelcomeEmail(WsiteCode, StaffMember)
+					EmailSubject = CStr(TransformText(WsiteCode))
+
+					EmailAttachmentFiles = New List(Of String)
+
+					With ThisOnboarding
+						For iIndex As Integer = 0 To .ListOfStandardEmailAttachments.Count - 1
+							Dim Attachment As SportalFileStore
+							Attachment = .ListOfStandardEmailAttachments(iIndex)
+							EmailAttachmentFiles.Add(Attachment.GetFileToDisk("", ""))
+						Next
+					End With
+
+					frmPreview = New frmOnboardingEmailPreview(txtEmail.Text, AddEmailTo, EmailSubject, EmailBody, EmailAttachmentFiles)
+
+					SkinModule.SkinFormAndFitScreen(frmPreview, True)
+
+					If (frmPreview.ShowDialog() <> DialogResult.OK) Then
+						' At least one file is too big
+						MessageBoxCompat.ShowMessage(Me, "Cannot save this staff record as at least one of the selected attchements is too big", MsgBoxStyle.OkOnly, Nothing)
+						Return result
+					End If
+
+					' Status moves to Sent_To_Employee only after the preview returns OK, and the
+					' second save stores the sent details.
+					StaffMember.OnBoardingStatus = OnBoardingStaffInfo.eOnboardingStatus.Sent_To_Employee
+					StaffMember.WelcomeEmailHTML = frmPreview.EmailbodyUsed
+					SetWelcomeEmailSent(StaffMember, True)
+					StaffMember.WelcomeEmailSentOn = Now
+					' The recipient recorded is the one shown in the preview, not the email box on
+					' this form.
+					SetWelcomeEmailSentTo(StaffMember, GetEmailPreviewRecipient(frmPreview).Text)
+
+					ApplyStaffUpdate(GetPinCode(StaffMember), StaffMember, OnBoardingConfig.eUpdateactions.Save)
+
+					MessageBoxCompat.ShowMessage(Me, CStr(ResolveControlIndex(425266)), MsgBoxStyle.OkOnly, Nothing)
+				End If
+
+			Catch ex As Exception
+				' Any exception only shows a message, and result stays True, so the caller still
+				' sees success.
+				MessageBoxCompat.ShowMessage(Me, CStr(ResolveControlIndex(425498)), MsgBoxStyle.OkOnly, Nothing)
+			End Try
+
+			Return result
+
+		End Function
+
+
+	End Class
+End Namespace

@@ -1,0 +1,32 @@
+Namespace WelroDex
+Partial Public Class frmEndOfDay_API_Faster
+    Inherits Form
+
+    Private Sub HandleFormShown(sender As Object, e As EventArgs)
+        If IsFormUnavailable(Me) Then
+            Return
+        End If
+
+        If AppSettings.ControlHelpers.CaptureInProgress Then
+            Return
+        End If
+
+        ' Open from the first date whose timesheet is still unsubmitted.
+        ProcessShown(True, True, ToShownDate(ClockOn.Rules.ClockOnHelpers.GetFirstUnsubmittedTimesheetDate(Me, True)))
+    End Sub
+
+    Public Sub BlockCallsToRefreshMe()
+        _isLoaded = True
+    End Sub
+
+    Public Sub UnblockCallsToRefreshMe(ByVal AndThenCallRefreshMe As Boolean, ByVal DoFillCostSubmitted As Boolean)
+        ' Clear the flag before refreshing, so a refresh that checks it is not blocked.
+        _isLoaded = False
+
+        If AndThenCallRefreshMe Then
+            RefreshMe(DoFillCostSubmitted)
+        End If
+    End Sub
+
+End Class
+End Namespace

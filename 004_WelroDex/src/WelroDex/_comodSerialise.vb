@@ -1,0 +1,202 @@
+Namespace WelroDex
+Partial Public Module _comodSerialise
+    Public Sub ReadMachineSettings()
+        Dim FromAppData As Boolean
+        Dim APPDATALocation As String
+
+        'Get the Machine Settings from the serialised file (if it exists)
+        APPDATALocation = My.Computer.FileSystem.GetParentPath(My.Application.Info.DirectoryPath)
+        If Not (My.Computer.FileSystem.FileExists(APPDATALocation & sMachineSettingsFile)) Then
+            'This should never get called, however unforeseen circumstances could mean that we don't actually have a machine settings file in the folder
+            'where our running code is, in which case we need a sensible place to look
+            Machine = WelroDex.Cloud.Session.modSession.ReadTheObject(Of clMachineSettings)(False, Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\", "Settings.wms", New clMachineSettings, True, True, FromAppData, True)
+            ' FromAppData is tested after the read, so the ReadTheObject result is kept only when
+            ' it reports a file load; otherwise ReadAPIObject reads the same path again.
+            If FromAppData = True Then
+                Exit Sub
+            End If
+            Machine = ReadAPIObject(Of clMachineSettings)(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\", "Settings.wms", New clMachineSettings, False, False, False, True, False)
+            Exit Sub
+        End If
+
+        Machine = WelroDex.Cloud.Session.modSession.ReadTheObject(Of clMachineSettings)(False, APPDATALocation, "Settings.wms", New clMachineSettings, True, True, FromAppData, True)
+        If FromAppData = True Then
+            Exit Sub
+        End If
+        Machine = ReadAPIObject(Of clMachineSettings)(False, Nothing, APPDATALocation, "Settings.wms", New clMachineSettings, False, False, False, True, False)
+    End Sub
+    ''' <summary>
+    ''' The same existence test as ReadMachineSettings picks the folder, so settings are saved where
+    ''' they will be read from next time.
+    ''' </summary>
+    Public Sub WriteMachineSettings()
+        Dim APPDATALocation As String
+
+        APPDATALocation = My.Computer.FileSystem.GetParentPath(My.Application.Info.DirectoryPath)
+        If My.Computer.FileSystem.FileExists(APPDATALocation & sMachineSettingsFile) = True Then
+            WriteAPIObject(False, Nothing, APPDATALocation, "Settings.wms", Machine, True, False, "", False)
+        Else
+            WriteAPIObject(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\", "Settings.wms", Machine, True, False, "", False)
+        End If
+    End Sub
+    Public Sub ReadLocOpts(ByVal Form As System.Windows.Forms.Form, Optional ByVal OverrideSessionHost As String = "", Optional ByVal OverrideSessionUsername As String = "")
+        Dim LOs As ObsaTo.Core.LocationOptions
+        LOs = Nothing
+        ' With no GarviDex and a licence, a temporary GarviDex exists only for this read and is
+        ' cleared afterwards, so global state is left as it was. This path also skips the
+        ' LocationName fallback below.
+        If GarviDex Is Nothing AndAlso IsLicensed() Then
+            GarviDex = New clGarviDexSettings
+            Licensing.LocationOptionsFile.Read(Form, LOs)
+            LocOpts = ConvertLocationOptionsToOldFormat(LOs, gCurrentLoginSettings)
+            GarviDex = Nothing
+            Exit Sub
+        End If
+        Licensing.LocationOptionsFile.Read(Form, LOs)
+        LocOpts = ConvertLocationOptionsToOldFormat(LOs, gCurrentLoginSettings)
+        If LocOpts.LocationName = "" Then
+            ' With exactly five command-line arguments an empty LocationName stays empty.
+            If My.Application.CommandLineArgs.Count = 5 Then
+                Exit Sub
+            End If
+            ' Loc must already be loaded, since it is dereferenced here.
+            LocOpts.LocationName = Loc.LocationName
+        End If
+    End Sub
+    Public Sub WriteLocOpts(ByVal Form As System.Windows.Forms.Form)
+        Dim outOrigLocationOptions As ObsaTo.Core.LocationOptions
+        outOrigLocationOptions = WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToNewLocOptsFormat(LocOpts, gCurrentLoginSettings)
+        WriteFormLocation(Form, outOrigLocationOptions)
+    End Sub
+    Public Sub UploadLocOptsToServer(ByVal Form As System.Windows.Forms.Form)
+        Dim outLoginSettingsToChange As ObsaTo.Core.LoginSettings = Nothing
+        Dim outLocationOptionsToChange As ObsaTo.Core.LocationOptions = WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToNewLocOptsFormat(LocOpts, outLoginSettingsToChange)
+        ' With exactly five command-line arguments the location options are not uploaded, but
+        ' login settings still are.
+        If My.Application.CommandLineArgs.Count = 5 Then
+        Else
+            If outLocationOptionsToChange.LocationName = "" Then
+                outLocationOptionsToChange.LocationName = Loc.LocationName
+            End If
+            WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.Write(Nothing, Loc.Username, gOrigLocationOptions, outLocationOptionsToChange, False, True)
+        End If
+        WelroDex.SecurityUtilsv2_0.modAPISecurityv2_0.WriteLoginSettings(Nothing, Access.UserName, GetAccessPassword(Access), gOrigLoginSettings, outLoginSettingsToChange, False, True)
+        ' The uploaded login settings become gOrigLoginSettings, and gCurrentLoginSettings is
+        ' rebuilt from them through Clone, so both start from what was just sent.
+        gOrigLoginSettings = outLoginSettingsToChange
+        gCurrentLoginSettings = Clone(Of ObsaTo.Core.LoginSettings)(gOrigLoginSettings)
+    End Sub
+    Public Sub ReadLocationSettings()
+        Dim FromAppData As Boolean
+        FromAppData = False
+        Loc = WelroDex.Cloud.Session.modSession.ReadTheObject(Of clLocation)(False, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, New clLocation, True, True, FromAppData, False)
+        ' ReadAPIObject is tried only when ReadTheObject did not report a file load.
+        If Not FromAppData Then
+            Loc = ReadAPIObject(Of clLocation)(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, New clLocation, False, False, False, False, False)
+        End If
+        ' Only with no command-line arguments: if the file written by WriteLocationSettings is at
+        ' this path, Loc is replaced by the development location data and the file is deleted, so
+        ' the swap happens once.
+        If My.Application.CommandLineArgs.Count = 0 Then
+            If My.Computer.FileSystem.FileExists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile) Then
+                My.Computer.FileSystem.ReadAllText(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile)
+                Loc = ReadLocationDataInDevMode()
+                My.Computer.FileSystem.DeleteFile(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile)
+            End If
+        End If
+    End Sub
+    ''' <summary>
+    ''' Same two-step read as ReadLocationSettings, but from DevelopmentLocationV2.xml.
+    ''' </summary>
+    Public Function ReadLocationDataInDevMode() As clLocation
+        Dim FromAppData As Boolean
+        Dim GotLoc As clLocation
+        GotLoc = WelroDex.Cloud.Session.modSession.ReadTheObject(Of clLocation)(False, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", "DevelopmentLocationV2.xml", New clLocation, True, True, FromAppData, False)
+        If FromAppData Then
+            ReadLocationDataInDevMode = GotLoc
+        Else
+            ReadLocationDataInDevMode = ReadAPIObject(Of clLocation)(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", "DevelopmentLocationV2.xml", New clLocation, False, False, False, False, False)
+        End If
+    End Function
+    Public Sub WriteLocationSettings()
+        ' The file holding sDebugMainSiteName is written only with more than one command-line
+        ' argument and a different username, and never over an existing file.
+        If My.Application.CommandLineArgs.Count > 1 Then
+            If Loc.Username <> sDebugMainSiteName Then
+                If Not My.Computer.FileSystem.FileExists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile) Then
+                    My.Computer.FileSystem.WriteAllText(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile, sDebugMainSiteName, False)
+                End If
+            End If
+        End If
+        WriteAPIObject(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, Loc, False, False, "", False)
+    End Sub
+    Public Function ReadGlobalSettings(ByVal Form As System.Windows.Forms.Form, ByVal GetLock As Boolean, _
+                              Optional ByVal ReEnableControlsOnSuccess As Boolean = True, _
+                                  Optional ByVal RefreshFromServer As Boolean = True, _
+                                      Optional ByVal SuppressAllErrorMessages As Boolean = False) As Boolean
+        Dim Mappings As ObsaTo.Core.Mappings
+        Dim origMappings As ObsaTo.Core.UserSettings
+        Dim changedMappings As ObsaTo.Core.UserSettings
+        Dim changedParallels As ObsaTo.Core.Parallel
+        Dim GotMappings As Boolean
+
+        ' With no GarviDex, no refresh and Rad enabled, a temporary GarviDex is set only for the
+        ' local file read. Mappings come from an empty Mappings object.
+        If GarviDex Is Nothing AndAlso Not RefreshFromServer AndAlso IsRadEnabled() Then
+            GarviDex = New clGarviDexSettings
+            origMappings = Nothing
+            UserSettingsStorage.UserSettingsFile.Read(Form, origMappings)
+            GlobalSettings = ConvertGlobalSettingsForPrinting(origMappings, New ObsaTo.Core.Mappings, _comodMain.UsingXero(False))
+            Colours = ConvertColoursForPrinting(origMappings)
+            GarviDex = Nothing
+            Return True
+        End If
+        ' Without a refresh, GlobalSettings and Colours keep their current values and True is
+        ' returned.
+        If Not RefreshFromServer Then
+            Return True
+        End If
+        changedMappings = Nothing
+        Mappings = Nothing
+        changedParallels = Nothing
+        GotMappings = WelroDex.UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ReadWithMappings(Form, WelroDex.Cloud.Session.modSession.Username, Nothing, changedMappings, Mappings, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        If GotMappings Then
+            GlobalSettings = ConvertGlobalSettingsForPrinting(changedMappings, Mappings, _comodMain.UsingXero(False))
+            Colours = ConvertColoursForPrinting(changedMappings)
+        ElseIf IsRadEnabled() AndAlso GarviDex IsNot Nothing Then
+            changedMappings = Nothing
+            UserSettingsStorage.UserSettingsFile.Read(Form, changedMappings)
+            GlobalSettings = ConvertGlobalSettingsForPrinting(changedMappings, New ObsaTo.Core.Mappings, _comodMain.UsingXero(False))
+            Colours = ConvertColoursForPrinting(changedMappings)
+            Return False
+        End If
+        ' Reaching this line needs GarviDex set, since it is dereferenced without a check.
+        If GarviDex.RunningParallelPayrolls Then
+            ' Parallel data is applied over the mapping result. A failed parallel read leaves
+            ' GlobalSettings as mapped and does not change the return value.
+            If WelroDex.ParallelUtilsv2_0.modAPIParallelsv2_0.Read(Form, WelroDex.Cloud.Session.modSession.Username, New ObsaTo.Core.Parallel, changedParallels, ReEnableControlsOnSuccess, SuppressAllErrorMessages) Then
+                WelroDex.ParallelUtilsv2_0.modAPIParallelsv2_0.PopulateclGlobalSettings(GlobalSettings, changedParallels)
+            End If
+        End If
+        Return GotMappings
+    End Function
+    Public Function ReadMappingsAPI2_0(ByVal Form As System.Windows.Forms.Form, ByVal SiteName As String, ByRef outOrigMappings As ObsaTo.Core.Mappings, ByRef outMappingsToChange As ObsaTo.Core.Mappings, ByVal ReEnableControlsOnSuccess As Boolean) As Boolean
+
+        ' GlobalSettings is filled from outMappingsToChange whatever Read returns.
+        ReadMappingsAPI2_0 = WelroDex.MappingUtilsv2_0.modAPIMappingsv2_0.Read(Form, SiteName, outOrigMappings, outMappingsToChange, ReEnableControlsOnSuccess, False)
+        WelroDex.MappingUtilsv2_0.modAPIMappingsv2_0.PopulateclGlobalSettings(GlobalSettings, outMappingsToChange)
+    End Function
+    Public Sub WriteMappingsAPI2_0(ByVal Form As System.Windows.Forms.Form, ByVal SiteName As String, ByRef OrigMappings As ObsaTo.Core.Mappings, ByRef ChangedMappings As ObsaTo.Core.Mappings, ByVal ReEnableControlsOnSuccess As Boolean)
+        ' GlobalSettings takes ChangedMappings before the server write, so it holds them even if
+        ' the write does not succeed.
+        WelroDex.MappingUtilsv2_0.modAPIMappingsv2_0.PopulateclGlobalSettings(GlobalSettings, ChangedMappings)
+        WelroDex.MappingUtilsv2_0.modAPIMappingsv2_0.Write(Form, SiteName, OrigMappings, ChangedMappings, ReEnableControlsOnSuccess)
+    End Sub
+    Public Function ReadParallelsAPI2_0(ByVal Form As System.Windows.Forms.Form, ByVal SiteName As String, ByRef outOrigParallels As ObsaTo.Core.Parallel, ByRef outParallelsToChange As ObsaTo.Core.Parallel, ByVal ReEnableControlsOnSuccess As Boolean, Optional ByVal SuppressAllErrorMessages As Boolean = False) As Boolean
+
+        ' As with mappings, GlobalSettings is filled whatever Read returns.
+        ReadParallelsAPI2_0 = WelroDex.ParallelUtilsv2_0.modAPIParallelsv2_0.Read(Form, SiteName, outOrigParallels, outParallelsToChange, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        WelroDex.ParallelUtilsv2_0.modAPIParallelsv2_0.PopulateclGlobalSettings(GlobalSettings, outParallelsToChange)
+    End Function
+End Module
+End Namespace

@@ -1,0 +1,25 @@
+Namespace WelroDex
+<Serializable()> _
+Public Class clBatches
+    Inherits List(Of clDetail)
+    <Serializable()> _
+    Public Class clDetail
+        Public Batch As String
+        Public Groups As clGroups
+    End Class
+    Public Function GetPayGroup(ByVal BatchName As String) As clGroups
+        Dim PayGroup As clGroups
+        Dim x As Integer
+        ' The first batch whose name matches wins.
+        For x = 0 To Count - 1
+            If Item(x).Batch = BatchName Then
+                PayGroup = _comodMain.Clone(Item(x).Groups)
+                Return PayGroup
+            End If
+        Next
+        ' Reached when the list is empty or no batch name matches.
+        PayGroup = _comodFiles.Groups
+        Return PayGroup
+    End Function
+End Class
+End Namespace

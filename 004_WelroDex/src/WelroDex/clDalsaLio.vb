@@ -1,0 +1,121 @@
+Imports System.IO
+Imports WelroDex.clSettings.enumCloudFileUpload
+
+Namespace WelroDex
+Partial Public Class clDalsaLio
+
+    Public ExceptionReport As clPrintData
+    Private _csvColumns As List(Of CsvColumn)
+
+#Region "Events"
+
+    Public Event GetStaffFile As GetStaffFileEventHandler
+
+#End Region
+
+#Region "Main Process Logic"
+    Public Function GetCSVHeadings() As String
+
+        Dim mCSVHeadings As String = ""
+
+        For i As Integer = 0 To (_csvColumns.Count - 1)
+            mCSVHeadings += _csvColumns(i).FirstText
+        Next
+
+        ' Only "ABN Number" followed by a comma is renamed, so the same heading as the final
+        ' column keeps its name.
+        If mCSVHeadings.Contains("ABN Number,") Then
+            mCSVHeadings = mCSVHeadings.Replace("ABN Number,", "External Reference,")
+        End If
+
+        ' Quotes are added once, around the whole joined text.
+        Return String.Concat("""", mCSVHeadings, """")
+
+    End Function
+
+    Public Function Process(Form As Form, EndDate As Date, ByRef ForTimesheets As List(Of clSubmittedItem), Optional OutputFile As String = "") As Boolean
+
+        Dim csvFile As String = String.Concat("""Creation Time:""", ",""", Format(Now(), "dd/MM/yyyy h:mm tt"), """")
+        'Master File Format :: Month Ending Date:,Effective Date:
+        csvFile += String.Concat(",""", Format(EndDate, "dd/MM/yyyy h:mm tt"), """")
+        ' Now() is read again here, so this stamp can differ from the creation time.
+        csvFile += String.Concat(",""", Format(Now(), "dd/MM/yyyy h:mm tt"), """")
+        For i As Integer = 0 To (ForTimesheets.Count - 1)
+            csvFile += BuildExceptionText(ForTimesheets(i), EndDate)
+            ForTimesheets(i).Success = True
+        Next
+
+        ' Legacy Method
+        If OutputFile = "" Then
+            'we're being called from a tester
+            Return True
+        Else
+
+            Try
+                My.Computer.FileSystem.WriteAllText(OutputFile, csvFile, False, System.Text.Encoding.ASCII)
+            Catch ex As Exception
+                Call MsgBox("Error: " & ex.Message)
+                Return False
+            End Try
+
+            Return True
+
+        End If
+
+    End Function
+
+    Public Function ProcessAPI(ByVal PayrollSiteCode As String, PayrollGarviDex As ObsaTo.Core.GarviDexSettings,
+                               ByVal SiteStaffLists As SortedList(Of String, ObsaTo.Core.StaffList),
+                               ByVal EndDate As Date, ByRef ForTimesheets As List(Of clSubmittedItem),
+                               Optional ByVal OutputFile As String = "",
+                               Optional ByRef outError As String = "") As Boolean
+
+
+        Dim csvFile As String = ""
+
+        ' One timestamp is taken so the creation time and both later stamps always match.
+        Dim mCreationTime As Date = Now()
+
+        ' Each field's closing quote is added by the next statement, so these three lines must
+        ' stay together and in this order.
+        csvFile = """Creation Time:""" & ",""" & Format(mCreationTime, "dd/MM/yyyy h:mm tt")
+        'Master File Format :: Month Ending Date:,Effective Date:
+        csvFile += """" & ",""" & Format(EndDate, "dd/MM/yyyy h:mm tt") & """" & ",""" & Format(mCreationTime, "dd/MM/yyyy h:mm tt")
+        csvFile += """" & ",""" & Format(mCreationTime, "dd/MM/yyyy h:mm tt") & """"
+
+        For i As Integer = 0 To (ForTimesheets.Count - 1)
+            ' A site missing from SiteStaffLists gets an empty StaffList instead of failing.
+            Dim mSL As New ObsaTo.Core.StaffList
+            If SiteStaffLists.ContainsKey(ForTimesheets(i).SiteName) Then
+                mSL = SiteStaffLists.Item(ForTimesheets(i).SiteName)
+            End If
+            csvFile += ProcessTimesheetAPI(PayrollSiteCode, PayrollGarviDex, mSL, ForTimesheets(i), EndDate)
+            ' Items are marked done before the file is written, so a failed write still leaves
+            ' them marked.
+            ForTimesheets(i).Success = True
+        Next
+
+        ' Legacy Method
+        If OutputFile = "" Then
+            'we're being called from a tester
+            Return True
+        Else
+
+            Try
+                My.Computer.FileSystem.WriteAllText(OutputFile, csvFile, False, System.Text.Encoding.ASCII)
+            Catch ex As Exception
+                ' Errors go back through outError rather than a message box.
+                outError = "Error: " & ex.Message
+                Return False
+            End Try
+
+            Return True
+
+        End If
+
+    End Function
+
+#End Region
+
+End Class
+End Namespace

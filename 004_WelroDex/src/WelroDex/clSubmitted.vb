@@ -1,0 +1,212 @@
+Imports System.Xml
+Imports WelroDex.clGroups
+Imports WelroDex.clPayGroups
+
+Namespace WelroDex
+<Serializable>
+Partial Public Class clSubmitted
+    ''' <summary>
+    ''' Day arrays and day lists are indexed 0 to 13, one entry per day of the two-week timesheet.
+    ''' </summary>
+    Public TimeSheetStartDate As Date
+    Public AccrualsProcessed As Boolean
+    Public SoftwareVersion As String
+    Public Columns As clColumns, Rows As clRows
+    Public AllReallocatedToAnotherStore As Boolean
+    Public DayIsConfirmed() As Boolean, DayIsLocked() As Boolean, DayIsPublicHoliday() As Boolean
+    Public rawDayPHParts As List(Of List(Of clPeriod))
+    Public DayNotes() As String
+    Public rawDailySales As List(Of clDailySales)
+    Private miTotalRowCount As Integer, miRowsProcessed As Integer
+    Public WageRates As List(Of clWageRate)
+    Public Terminations As List(Of clTerm)
+    Public rawDeptsConfirmed As List(Of List(Of String))
+    Public rawDeptNotes As List(Of List(Of clDeptNotes))
+    Public rawBookmarks As List(Of List(Of clBookmark))
+    Public AllowancesSavedAtLeastOnce As Boolean
+    Public Audit As clAudit
+    Private ReallocatedSiteCodes As List(Of String)
+    Private SiteCode As String
+    Public rawBookmarkStaffCode As List(Of clBookmark)
+    Public OptAllow As List(Of clOptAllowance)
+    <System.Xml.Serialization.XmlElement(Namespace:="PayGroupNS")>
+    Public PayGroups As clPayGroup
+    <System.Xml.Serialization.XmlElement(Namespace:="StaffNS")>
+    Public Staff As clStaff
+    Public IsSubmitted As Boolean
+    Public CustomisedAward As ObsaTo.Core.CustomisedAward
+    Public Event ProgressChanged As ProgressChangedEventHandler
+
+    Default Public Property DepartmentNotes(ByVal DayIndex As Integer, ByVal Department As String) As String
+        Get
+            If rawDeptNotes Is Nothing Then
+                rawDeptNotes = New List(Of List(Of clDeptNotes))
+            End If
+            ' This pads to 14 day lists even after a shorter list has been loaded, so any DayIndex
+            ' from 0 to 13 is valid.
+            Do While rawDeptNotes.Count < 14
+                rawDeptNotes.Add(New List(Of clDeptNotes))
+            Loop
+            ' The first entry for the department wins. A getter miss returns "" and adds nothing.
+            ' The setter adds an entry only when none exists.
+            For i As Integer = 0 To rawDeptNotes(DayIndex).Count - 1
+                If rawDeptNotes(DayIndex)(i).Department = Department Then
+                    Return rawDeptNotes(DayIndex)(i).Notes
+                End If
+            Next
+            Return ""
+        End Get
+        Set(ByVal value As String)
+            If rawDeptNotes Is Nothing Then
+                rawDeptNotes = New List(Of List(Of clDeptNotes))
+            End If
+            Do While rawDeptNotes.Count < 14
+                rawDeptNotes.Add(New List(Of clDeptNotes))
+            Loop
+            For i As Integer = 0 To rawDeptNotes(DayIndex).Count - 1
+                If rawDeptNotes(DayIndex)(i).Department = Department Then
+                    rawDeptNotes(DayIndex)(i).Notes = value
+                    Exit Property
+                End If
+            Next
+            Dim note As New clDeptNotes
+            note.Department = Department
+            note.Notes = value
+            rawDeptNotes(DayIndex).Add(note)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' There is one staff code per department for the whole roster, not per day.
+    ''' </summary>
+    Public Property BookmarkStaffCode(ByVal Department As String) As String
+        Get
+            If rawBookmarkStaffCode Is Nothing Then
+                rawBookmarkStaffCode = New List(Of clBookmark)
+            End If
+            For i As Integer = 0 To rawBookmarkStaffCode.Count - 1
+                If rawBookmarkStaffCode(i).Department = Department Then
+                    Return rawBookmarkStaffCode(i).StaffCode
+                End If
+            Next
+            Return ""
+        End Get
+        Set(ByVal value As String)
+            If rawBookmarkStaffCode Is Nothing Then
+                rawBookmarkStaffCode = New List(Of clBookmark)
+            End If
+            For i As Integer = 0 To rawBookmarkStaffCode.Count - 1
+                If rawBookmarkStaffCode(i).Department = Department Then
+                    rawBookmarkStaffCode(i).StaffCode = value
+                    Exit Property
+                End If
+            Next
+            Dim bookmark As New clBookmark
+            bookmark.Department = Department
+            bookmark.StaffCode = value
+            rawBookmarkStaffCode.Add(bookmark)
+        End Set
+    End Property
+
+    Public Property Bookmark(ByVal DayIndex As Integer, ByVal Department As String) As clBookmark
+        Get
+            ' The 14 day lists are built only when the list is missing or empty. A shorter
+            ' non-empty list is kept as it is, so DayIndex must fall inside it.
+            If rawBookmarks Is Nothing OrElse rawBookmarks.Count = 0 Then
+                rawBookmarks = New List(Of List(Of clBookmark))
+                For i As Integer = 0 To 13
+                    rawBookmarks.Add(New List(Of clBookmark))
+                Next
+            End If
+            For i As Integer = 0 To rawBookmarks(DayIndex).Count - 1
+                If rawBookmarks(DayIndex)(i).Department = Department Then
+                    Return rawBookmarks(DayIndex)(i)
+                End If
+            Next
+            ' Reading a department with no bookmark adds an empty one for that day. Because the
+            ' stored object is returned, edits made to it are kept.
+            Dim newBookmark As New clBookmark
+            newBookmark.Department = Department
+            rawBookmarks(DayIndex).Add(newBookmark)
+            Return newBookmark
+        End Get
+        Set(ByVal value As clBookmark)
+            If rawBookmarks Is Nothing OrElse rawBookmarks.Count = 0 Then
+                rawBookmarks = New List(Of List(Of clBookmark))
+                For i As Integer = 0 To 13
+                    rawBookmarks.Add(New List(Of clBookmark))
+                Next
+            End If
+            For i As Integer = 0 To rawBookmarks(DayIndex).Count - 1
+                If rawBookmarks(DayIndex)(i).Department = Department Then
+                    rawBookmarks(DayIndex)(i) = value
+                    Exit Property
+                End If
+            Next
+            rawBookmarks(DayIndex).Add(value)
+        End Set
+    End Property
+
+    Public Property DayPHParts(ByVal Index As Integer) As List(Of clPeriod)
+        Get
+            If rawDayPHParts Is Nothing OrElse rawDayPHParts.Count = 0 Then
+                rawDayPHParts = New List(Of List(Of clPeriod))
+                For i As Integer = 0 To 13
+                    rawDayPHParts.Add(New List(Of clPeriod))
+                Next
+            End If
+            ' Reading a public holiday day replaces whatever parts were stored with the single
+            ' period (0, 0, 24, 0), so partial periods saved for that day are lost.
+            ' DayIsPublicHoliday must already hold an element at Index.
+            If DayIsPublicHoliday(Index) Then
+                rawDayPHParts(Index) = New List(Of clPeriod)
+                rawDayPHParts(Index).Add(New clPeriod(0, 0, 24, 0))
+            End If
+            Return rawDayPHParts(Index)
+        End Get
+        Set(ByVal value As List(Of clPeriod))
+            If rawDayPHParts Is Nothing OrElse rawDayPHParts.Count = 0 Then
+                rawDayPHParts = New List(Of List(Of clPeriod))
+                For i As Integer = 0 To 13
+                    rawDayPHParts.Add(New List(Of clPeriod))
+                Next
+            End If
+            If DayIsPublicHoliday(Index) Then
+                rawDayPHParts(Index) = New List(Of clPeriod)
+                rawDayPHParts(Index).Add(New clPeriod(0, 0, 24, 0))
+            End If
+            ' Value must not be Nothing, since its Count is read next. The list is stored as
+            ' given, so later changes by the caller show here.
+            rawDayPHParts(Index) = value
+            ' An empty list clears the day's public holiday flag. A non-empty list never sets it.
+            If rawDayPHParts(Index).Count = 0 Then
+                DayIsPublicHoliday(Index) = False
+            End If
+        End Set
+    End Property
+
+    Public Function GetDayPHParts() As List(Of List(Of clPeriod))
+        Dim i As Integer
+        If rawDayPHParts Is Nothing OrElse rawDayPHParts.Count = 0 Then
+            rawDayPHParts = New List(Of List(Of clPeriod))
+            For i = 0 To 13
+                rawDayPHParts.Add(New List(Of clPeriod))
+            Next
+        End If
+        ' Public holiday days are normalised before returning. The returned list is the stored
+        ' one, not a copy.
+        For dayIndex As Integer = 0 To 13
+            If DayIsPublicHoliday(dayIndex) Then
+                rawDayPHParts(dayIndex) = New List(Of clPeriod)
+                rawDayPHParts(dayIndex).Add(New clPeriod(0, 0, 24, 0))
+            End If
+        Next
+        Return rawDayPHParts
+    End Function
+
+    Public Function GetHourlyCosts(ByVal DayIndex As Integer, ByVal ByDepartment As Boolean) As TimeCosts
+        Return HourlyCosts(DayIndex, ByDepartment)
+    End Function
+
+End Class
+End Namespace

@@ -1,0 +1,36 @@
+Imports System.Data.OleDb
+Imports C1.C1Report
+Imports BaseUtils
+Imports Renci
+Imports C1.Win.C1Chart
+
+Namespace WelroDex
+Partial Public Class clsFormWrappers
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Partial Public Class frmRGClockOnDepartmentandRoleMobileOnly
+        Inherits frmRGClockOnDeptandRole
+
+        Private _utils As Utils
+
+        Public Sub FormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
+            ' The suffix gives this report an ID distinct from the department-and-role report it
+            ' extends.
+            ReportID = ReportID & ModRoster.msMobileOnly
+            ' Copied after the suffix, so BaseReportName is looked up by the mobile-only ID.
+            BaseReportId = ReportID
+            ReportTitle = moTranslate.GetSilent(TransTypes.XlatReportTitle)
+            BaseReportName = moTranslate.GetSilent(BaseReportId)
+            Me.gbOptions.Visible = False
+
+            AddHandler ReportReady, AddressOf StripNoTimes
+        End Sub
+
+    End Class
+
+End Class
+
+End Namespace

@@ -1,0 +1,78 @@
+Imports ObsaTo
+
+Namespace WelroDex
+''' <summary>
+''' Holds the local accrual-import layout types and delegates the actual file import to
+''' BridaToAPIv2_0.Core.Accruals.ImportAccrualsFile.
+''' </summary>
+Public Class clsGenericAccrImport
+    Public Class clsFileMapping
+        ''' <summary>
+        ''' Values are carried across to the Core mappings as their underlying numbers, so the
+        ''' member order here must match the Core type's order.
+        ''' </summary>
+        Public Enum eHowToFindStaff
+            EmpID
+            EmployeeCode
+        End Enum
+
+        ''' <summary>
+        ''' Order is significant for the same reason as eHowToFindStaff, because the number is what
+        ''' gets stored.
+        ''' </summary>
+        Public Enum eDataOrientation
+            RowsCodesOnLeft
+            RowsCodesOnRight
+            ColCodesOnTop
+            ColCodesOnBottom
+        End Enum
+
+        Public FirstRowOfColHeadings As Integer = 0
+        Public LastRowOfColHeadings As Integer = 0
+        Public AccrualInfo As New List(Of ColCodePair)
+        Public ProfileName As String
+        Public PayGroupBatch As String
+        Public IDList As New List(Of ColCodePair)
+        Public DataOrientation As eDataOrientation
+        Public FindstaffUsing As eHowToFindStaff
+        ''' <summary>
+        ''' Nothing means no stamp, and it round-trips as GuildStamp.Set = False.
+        ''' </summary>
+        Public GuildDateTimeStamp As Date?
+    End Class
+
+    Public Class ColCodePair
+        Public AccrualName As String
+        Public ColName As String
+        Public ColNum As Integer
+        Public DesignerButtonName As String
+        Public DesignerButtonText As String
+
+    End Class
+
+    Public ProfileName As String
+    Public Class clsImportLayout
+        Public ImportOptions As New Core.ImportOptions
+        Public FirstRowOfColHeadings As Integer = 0
+        Public LastRowOfColHeadings As Integer = 0
+        Public AccrualInfo As List(Of ColCodePair)
+        Public GuildDateTimeStamp As Date?
+        Public DataOrientation As Core.AFMDataOrientation
+        Public StaffMatch As Core.AFMStaffMatching
+
+    End Class
+
+    Public Shared Sub ImportData(ByVal Layout As clsImportLayout, ByVal FileName As String, ByVal CommonData As Core.CommonData, ByVal Sites As Core.APIDictionaryList(Of String, Core.SiteData), Optional ByVal sTABSLongNameOFCallingSite As String = "")
+        BridaToAPIv2_0.Core.Accruals.ImportAccrualsFile(Layout, FileName, CommonData, Sites, sTABSLongNameOFCallingSite)
+    End Sub
+
+    ''' <summary>
+    ''' Same import limited to one site; note ForSite comes before CommonData here but CommonData
+    ''' comes first in the other overload.
+    ''' </summary>
+    Public Shared Sub ImportData(ByVal Layout As clsImportLayout, ByVal FileName As String, ByVal ForSite As Core.SiteData, ByVal CommonData As Core.CommonData, Optional ByVal sTABSLongNameOFCallingSite As String = "")
+        BridaToAPIv2_0.Core.Accruals.ImportAccrualsFile(Layout, FileName, ForSite, CommonData, sTABSLongNameOFCallingSite)
+    End Sub
+
+End Class
+End Namespace

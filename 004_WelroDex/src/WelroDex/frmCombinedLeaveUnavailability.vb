@@ -1,0 +1,123 @@
+Imports ObsaTo
+Imports ObsaTo.Core
+Imports ObsaTo.Model
+Imports ObsaTo.ServiceWrapper
+Imports C1.Win.C1FlexGrid
+Imports WelroDex.Cloud
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmCombinedLeaveUnavailability
+    Inherits System.Windows.Forms.Form
+    Implements Global.Availability.Dialogs.AvailabilityForm.AvailabilityUpdater
+
+#Region "Declarations"
+
+    'Required by the Windows Form Designer
+    Private _components As System.ComponentModel.IContainer
+
+    Friend WithEvents c1tt As C1.Win.C1SuperTooltip.C1SuperTooltip
+
+    ''' <summary>
+    ''' This keeps the time of day as well as the date, taken when the form is built.
+    ''' </summary>
+    Private SelectedDate As DateTime = Now
+    ''' <summary>
+    ''' A Visual Basic array bound is the upper index, so DayCounts and StaffNamesByDay each hold
+    ''' 140 entries, indices 0 to 139.
+    ''' </summary>
+    Private DayCounts(139) As Integer
+    ''' <summary>
+    ''' Every element starts as Nothing, so each list must be created before anything is added to
+    ''' it.
+    ''' </summary>
+    Private StaffNamesByDay(139) As List(Of String)
+    Private HasRequestedLeaves As Boolean = True
+    Private IsSiteDisabled As Boolean = False
+    Private _stateFlag As Boolean = False
+    Private AvailabilityOff As Boolean = False
+    Private _roleNames As New List(Of String)
+    ''' <summary>
+    ''' A SortedList keeps its keys in order and throws on a duplicate Add, so each key here can
+    ''' appear only once.
+    ''' </summary>
+    Private _departmentStaffLists As New SortedList(Of String, List(Of String))
+    Public AllowedDepartments As New List(Of String)
+    ''' <summary>
+    ''' Dictionary.Add throws on a duplicate key, so a department can map to only one value.
+    ''' </summary>
+    Private DepartmentLookup As New Dictionary(Of String, String)
+    Private _leaveCodeGroups As New SortedList(Of String, List(Of String))
+    Private dictUnavailDesc As New SortedList(Of String, List(Of String))
+    Private SelectedStaff As New List(Of String)
+    Private _lastRefreshTime As DateTime = New DateTime(2000, 1, 1)
+    Private _leaveRequestTotal As Integer = 0
+    Private _unavailabilityRequestTotal As Integer = 0
+    Private _utils As New ebutils()
+    ''' <summary>
+    ''' Field initializers run before the constructor body, so the session username must already be
+    ''' set when this form is created. Changing the username later leaves this text unchanged.
+    ''' </summary>
+    Private _captionText As String = WelroDex.Cloud.Session.modSession.Username
+    Public mStaff As clStaff
+    Private _staffItem As StaffListItem
+    Private _compareStaffItem As StaffListItem
+    Private _leaveDates As clsLeaveDates
+    Private _secondaryLeaveDates As clsLeaveDates
+    Private _availabilityList2 As AvailabilityList
+    Private _availabilityList As AvailabilityList
+    Private _deptFilterRefreshing As Boolean = False
+    Private _isFiltering As Boolean = False
+    Private _excludedStatus As String = ""
+    Private _leaveTable As DataTable
+    Private _unavailabilityTable As DataTable
+    Private _leaveCodes As New SortedList(Of String, clsSportalLeavecodes)
+    Private _calendarDirty As Boolean = False
+    Private _filtersApplied As Boolean = False
+    Private _gridsReady As Boolean = False
+    Private _rowsByDate As New SortedList(Of String, List(Of C1.Win.C1FlexGrid.Row))
+    ''' <summary>
+    ''' This is fixed when the form is built and is never recomputed. For example, a form opened on
+    ''' the 15th of May gets the 15th of April of the year before. AddMonths clamps the day, so
+    ''' opening on the 31st can give the 30th or an earlier last day of the month.
+    ''' </summary>
+    Private _earliestLeaveDate As DateTime = Now.AddMonths(-13)
+    Private _attachments As New SortedList(Of String, ListOfLeaveRequestAttachments)
+    Private _printBitmap As Bitmap
+
+#End Region
+
+#Region "Form"
+
+    ' This form now shows both a calendar view, that includes
+    ' allocated leave and unavailability, and also a list view of requests
+    ' and approvals...
+
+    Public Sub New()
+
+        ' This call is required by the designer.
+        InitializeComponent()
+
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' The Finally makes sure the base form is always disposed, even if disposing the container
+        ' throws.
+        Try
+            ' The container is disposed only on an explicit Dispose call, not from the finaliser,
+            ' where other managed objects may already be gone. It can be Nothing if no designer
+            ' component created it.
+            If disposing AndAlso _components IsNot Nothing Then
+                _components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,282 @@
+Option Explicit On
+
+
+Imports System.Data.SqlClient
+Imports ObsaTo.Core.Chart
+Imports System.Windows.Forms.MouseEventArgs
+Imports ObsaTo.Core
+Imports ObsaTo.APIControl
+Imports ObsaTo.Core.Timesheet
+
+Namespace WelroDex
+Partial Public Class frmEndOfDay_API
+    Inherits System.Windows.Forms.Form
+
+    Private _currentDayIndex As Int32
+
+    Protected miDayIndexBase14 As Int32
+    Private BaseDate As DateTime
+    Protected mtTimesheetStartDate As DateTime
+
+    Private Sub BuildSalesGrid()
+
+        Dim c1c As DataGridViewColumn
+
+        Dim blnScrollVisible As Boolean
+
+        Dim dpts As List(Of String)
+
+        Dim i As Int32
+
+        Dim foreC As Color, backC As Color
+
+        Dim j As Int32, k As Int32
+
+        Dim sngSales As Single, sngDeptSales As Single, sngLottoSales As Single, sngCostCentreSales As Single
+
+        Dim dtNow As DateTime
+        Dim sPosName As String
+        Dim posType As modEnums.enmSalesType
+        Dim vsbMain As VScrollBar
+
+        ' With sales hidden, the grid is still built when cost centres are in use and sales are
+        ' forced by cost centre.
+        If Not _comodFiles.SiteSettings.ShowSales Then
+            If Not _comodFiles.GarviDex.UseCostCentres Then Exit Sub
+            If Not _comodFiles.GarviDex.ForceSalesByCostCentre Then Exit Sub
+        End If
+
+        ' Detached so that filling the cells below does not raise OnGridCellChanged; every path
+        ' past this point ends at HookEvents, which attaches it again. The exits above return
+        ' before it is detached.
+        RemoveHandler grdSales.CellValueChanged, AddressOf OnGridCellChanged
+
+        ' The grid is hidden here, but the handler is still reattached at HookEvents.
+        If _comodFiles.GarviDex.EndOfDayByDepartment AndAlso Not _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
+            grdSales.Visible = False
+            GoTo HookEvents
+        End If
+
+        grdSales.Visible = True
+
+        If _comodFiles.Depts.Use AndAlso _comodFiles.Depts.Items.Count > 0 Then GoTo GetDepts
+
+        If _comodFiles.GarviDex.SeparateSalesByDepartment AndAlso _comodFiles.GarviDex.Departments.Count > 0 Then GoTo GetDepts
+
+        GoTo GetCostCentreSales
+
+GetDepts:
+
+        ' When department sales are not kept at site level, this falls through to the cost centre
+        ' test and then to a single total column.
+        If _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then GoTo DeptSales
+
+GetCostCentreSales:
+
+        If _comodFiles.GarviDex.UseCostCentres AndAlso _comodFiles.GarviDex.ForceSalesByCostCentre Then GoTo DeptSales
+
+        c1c = New DataGridViewColumn
+
+        c1c.HeaderText = CStr(GetObjectByIndex(181262))
+
+        c1c.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+
+        c1c.DefaultCellStyle.Format = "0.00"
+
+        c1c.CellTemplate = New DataGridViewTextBoxCell
+
+        c1c.CellTemplate.Style.Format = ""
+
+        c1c.Width = 100
+
+        grdSales.Columns.Add(c1c)
+
+        GoTo AddLotto
+
+DeptSales:
+
+        dpts = New List(Of String)
+
+        If _comodFiles.GarviDex.UseCostCentres AndAlso _comodFiles.GarviDex.ForceSalesByCostCentre Then
+            dpts = _comodMain.Clone(Of List(Of String))(_comodFiles.GarviDex.CostCentres)
+        Else
+            dpts = _comodMain.Clone(Of List(Of String))(_comodFiles.GarviDex.GetAllDepartmentNames())
+        End If
+
+        For i = 0 To dpts.Count - 1
+
+            c1c = New DataGridViewColumn
+
+            c1c.HeaderText = dpts(i)
+
+            c1c.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+
+            c1c.DefaultCellStyle.Format = "0.00"
+
+            c1c.CellTemplate = New DataGridViewTextBoxCell
+
+            c1c.CellTemplate.Style.Format = ""
+
+            c1c.Width = 100
+
+            _comodFiles.Colours.GetDeptColours(dpts(i), foreC, backC)
+
+            c1c.DefaultCellStyle.ForeColor = foreC
+
+            c1c.DefaultCellStyle.BackColor = backC
+
+            ' Filtered-out departments are hidden rather than skipped, so column indexes still
+            ' match the department list.
+            If _comodFiles.GarviDex.EndOfDayByDepartment AndAlso Not msDepartmentFilter.Contains(dpts(i)) Then
+                c1c.Visible = False
+            End If
+
+            grdSales.Columns.Add(c1c)
+
+        Next i
+
+AddLotto:
+
+        If _comodFiles.GarviDex.ShowXLottoFigures Then
+
+            c1c = New DataGridViewColumn
+
+            c1c.HeaderText = CStr(GetObjectByIndex(622094))
+
+            c1c.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+
+            c1c.DefaultCellStyle.Format = "0.00"
+
+            c1c.CellTemplate = New DataGridViewTextBoxCell
+
+            c1c.CellTemplate.Style.Format = ""
+
+            c1c.Width = 100
+
+            grdSales.Columns.Add(c1c)
+
+        End If
+
+        grdSales.Rows.Add()
+
+        grdSales.Rows(0).HeaderCell.Value = CStr(GetObjectByIndex(237440)) & CStr(If(_comodFiles.SiteSettings.UseSales, GetObjectByIndex(191182), GetObjectByIndex(622112)))
+
+        If _comodFiles.GarviDex.UseCostCentres AndAlso _comodFiles.GarviDex.ForceSalesByCostCentre Then
+
+            ' Cell j is filled from CostCentres(j), matching the column order built from the same
+            ' cost centre list above.
+            For j = 0 To _comodFiles.GarviDex.CostCentres.Count - 1
+                sngCostCentreSales = mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo(_comodFiles.GarviDex.CostCentres(j)).ActualSales
+                ' A zero total shows as a blank cell. Other values get two decimals, e.g. 1234.5
+                ' shows as "1234.50".
+                If sngCostCentreSales <> 0 Then
+                    grdSales.Rows(0).Cells(j).Value = Format(sngCostCentreSales, "0.00")
+                Else
+                    grdSales.Rows(0).Cells(j).Value = ""
+                End If
+            Next j
+
+        ElseIf _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
+
+            ' Cell k is filled from Departments(k), so the column at index k must hold the same
+            ' department.
+            For k = 0 To _comodFiles.GarviDex.Departments.Count - 1
+                sngDeptSales = mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo(_comodFiles.GarviDex.Departments(k).Name).ActualSales
+                If sngDeptSales <> 0 Then
+                    grdSales.Rows(0).Cells(k).Value = Format(sngDeptSales, "0.00")
+                Else
+                    grdSales.Rows(0).Cells(k).Value = ""
+                End If
+            Next k
+
+        Else
+
+            sngSales = mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo.Item(String.Empty).ActualSales
+
+            If sngSales <> 0 Then
+                grdSales.Rows(0).Cells(0).Value = Format(sngSales, "0.00")
+            Else
+                grdSales.Rows(0).Cells(0).Value = ""
+            End If
+
+        End If
+
+        ' The lotto column is always added last, so it is the last cell of the row.
+        If _comodFiles.GarviDex.ShowXLottoFigures Then
+            sngLottoSales = mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo.Item(CStr(GetObjectByIndex(189624))).ActualSales
+            If sngLottoSales <> 0 Then
+                grdSales.Rows(0).Cells(grdSales.Rows(0).Cells.Count - 1).Value = Format(sngLottoSales, "0.00")
+            Else
+                grdSales.Rows(0).Cells(grdSales.Rows(0).Cells.Count - 1).Value = String.Empty
+            End If
+        End If
+
+        blnScrollVisible = False
+
+        ' A visible horizontal scroll bar inside the grid would cover the sales row.
+        For Each hsb As HScrollBar In grdSales.Controls.OfType(Of HScrollBar)()
+            If hsb.Visible Then
+                blnScrollVisible = True
+                Exit For
+            End If
+        Next
+
+        ' Top moves up 22 and Height grows 22, so the grid's bottom edge stays put while the panel
+        ' above and the main scroll bar shrink.
+        If blnScrollVisible Then
+            _pnlTimes.Height -= 24
+            grdSales.Top -= 22
+            grdSales.Height += 22
+            vsbMain = CType(GetMainScrollBar(Me), VScrollBar)
+            vsbMain.Height -= 22
+        End If
+
+        If Not _comodFiles.GarviDex.UsingRalderex Then GoTo HookEvents
+
+        If Not _comodFiles.LocOpts.ProcessSalesOnThisPC Then GoTo HookEvents
+
+        dtNow = Now
+
+        ' A reload is only offered while the first cell is still blank, meaning no sales are shown
+        ' yet.
+        If grdSales.Rows(0).Cells(0).Value.ToString().Trim() <> "" Then GoTo HookEvents
+
+        sPosName = CStr(GetObjectByIndex(188930))
+
+        posType = _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType
+
+        Select Case posType
+            Case modEnums.enmSalesType.RALDEREX
+                sPosName = StringTable.StringTable.GetMessageText(188930)
+            Case modEnums.enmSalesType.Z_SOFTWARE
+                sPosName = CStr(GetObjectByIndex(188946))
+            Case modEnums.enmSalesType.BRIDATO_API
+                sPosName = CStr(GetObjectByIndex(188970))
+            Case modEnums.enmSalesType.BLUIZE
+                sPosName = CStr(GetObjectByIndex(188998))
+            Case modEnums.enmSalesType.MYOB
+                sPosName = StringTable.StringTable.GetMessageText(149172)
+            Case modEnums.enmSalesType.DOSHII
+                sPosName = CStr(GetObjectByIndex(189014))
+            ' LOTS keeps the default name set above.
+            Case modEnums.enmSalesType.LOTS
+            Case modEnums.enmSalesType.HANDL
+                sPosName = StringTable.StringTable.GetMessageText(189050)
+        End Select
+
+        ' Past days reload without asking. For today or a later day, the user is asked first
+        ' because the sales may still change.
+        If BaseDate.AddDays(_currentDayIndex).Date < dtNow.Date Then
+            ReloadSalesData()
+        ElseIf MessageBox.Show(Me, CStr(GetObjectByIndex(622140)) & sPosName & StringTable.StringTable.GetMessageText(4832) & CStr(If(_comodFiles.SiteSettings.UseSales, GetObjectByIndex(522544), GetObjectByIndex(522516))) & CStr(GetObjectByIndex(622190)), StringTable.StringTable.GetMessageText(143256), MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
+            ReloadSalesData()
+        End If
+
+HookEvents:
+
+        AddHandler grdSales.CellValueChanged, AddressOf OnGridCellChanged
+
+    End Sub
+
+End Class
+End Namespace

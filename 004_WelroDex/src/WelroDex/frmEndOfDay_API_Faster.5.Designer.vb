@@ -1,0 +1,9 @@
+Namespace WelroDex
+Partial Class frmEndOfDay_API_Faster
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents pbnotepad As System.Windows.Forms.PictureBox
+    Private WithEvents chkOnlyShowWorkedHours As CheckBox
+    Private WithEvents cboSort As ComboBox
+End Class
+End Namespace

@@ -1,0 +1,44 @@
+Namespace WelroDex
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmExceptionReport
+    Inherits System.Windows.Forms.Form
+
+    Private ResultGrid As C1.Win.C1FlexGrid.C1FlexGrid = New C1.Win.C1FlexGrid.C1FlexGrid()
+    Private IsInitialized As Boolean = True
+    ''' <summary>
+    ''' Shared, so there is one reference for the whole application rather than one per form.
+    ''' </summary>
+    Friend Shared DefaultInstance As frmExceptionReport
+
+    ''' <summary>
+    ''' The WithEvents controls stay Nothing until InitializeComponent has run, so nothing may touch
+    ''' them before this call.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' The Finally makes the base Dispose run even if disposing the components throws.
+        Try
+            ' Components is Nothing when the designer added no components. When disposing is False
+            ' the call comes from the finalizer, so other managed objects are left alone.
+            If disposing AndAlso Components IsNot Nothing Then
+                Components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private Components As System.ComponentModel.IContainer
+
+    Friend WithEvents ExportStaffCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents StaffListComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents SaveToExcelButton As System.Windows.Forms.Button
+End Class
+End Namespace

@@ -1,0 +1,348 @@
+Namespace WelroDex
+Partial Class frmImportAccruals
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Stage numbers are assigned only for the NONE and ASCENDER formats. Any other format keeps
+    ''' whatever values the stage fields already hold.
+    ''' </summary>
+    Private Sub InitializeWizard(sender As Object, e As EventArgs)
+        ' Returns before the pay-group lookup and grid setup so the form can open in the designer
+        ' without runtime data.
+        If IsDesignMode(Me) Then
+            Return
+        End If
+
+        ' CType throws InvalidCastException if the group current at this moment is not a
+        ' clPayGroup.
+        mpayUse = CType(GetGroupAtDate(_comodFiles.Groups, GetCurrentDateTime()), clGroups.clPayGroup)
+
+        If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.NONE Then
+            ' When a capture is in progress, the NONE branch skips this column insert. The
+            ' ASCENDER branch below inserts the same column unconditionally.
+            If Not AppSettings.ControlHelpers.CaptureInProgress Then
+                ' Inserted at index 1 so column 0 stays the tick column that CheckUncheckAllRows
+                ' reads.
+                DirectCast(GetGridColumns(UctGridConvertedData), uctGrid.columnAddInfo).Insert(1, 40, CStr(GetResourceString(320590)), uctGrid.enumType.TEXT, True, GetResourceString(320590), Nothing)
+            End If
+            ' ImportMode 2 with stages 3 to 6 is the same numbering the ASCENDER branch uses. Keep
+            ' the two branches in step.
+            ImportMode = 2
+            ImportStage = 3
+            ValidationStage = 4
+            ButtonStage = 5
+            LoadStage = 6
+            ' In this branch the NONE format still lets the user pick either multi-site combos or
+            ' a payroll format.
+            If MultiSiteImport Then
+                LoadMultiSiteCombos()
+            Else
+                LoadPayrollFormats()
+            End If
+        ElseIf _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+            ' ASCENDER shows only the first wizard panel and offers no custom import format.
+            pnlWizardOne.Visible = True
+            SetControlVisible(pnlWizardTwo, False)
+            btnDefineImportFormat.Visible = False
+            If Not AppSettings.ControlHelpers.CaptureInProgress Then
+                ' The data format combo gets a single item, which index 0 then selects.
+                AddComboItem(GetComboItems(cboDataFormat), GetResourceString(133298))
+            End If
+            cboDataFormat.SelectedIndex = 0
+            DirectCast(GetGridColumns(UctGridConvertedData), uctGrid.columnAddInfo).Insert(1, 40, CStr(GetResourceString(320590)), uctGrid.enumType.TEXT, True, GetResourceString(320590), Nothing)
+            ImportMode = 2
+            ImportStage = 3
+            ValidationStage = 4
+            ButtonStage = 5
+            LoadStage = 6
+        ElseIf MultiSiteImport Then
+            LoadMultiSiteCombos()
+        Else
+            LoadPayrollFormats()
+        End If
+
+        ' Runs in every branch, so the statistics grid is rebuilt each time the wizard
+        ' initialises.
+        SetGridInfo()
+    End Sub
+
+    Public Sub SetGridInfo()
+        Dim lastColumn As Integer
+        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = DirectCast(GetStatsGrid(Me), C1.Win.C1FlexGrid.C1FlexGrid)
+
+        ' Cutting the rows back to one first drops rows from an earlier run, so only the header
+        ' row plus the two label rows remain.
+        DirectCast(GetGridRows(grid), C1.Win.C1FlexGrid.RowCollection).Count = 1
+        SetRowCount(GetGridRows(grid), 3)
+        ' Seven columns, indices 0 to 6. Each one is named below, and the caption loop relies on
+        ' every index having a name.
+        SetColumnCount(GetGridColumns2(grid), 7)
+        ' Rows 1 and 2 carry their labels in column 0. Row 0 is left for the captions.
+        SetGridCell(grid, 1, 0, GetResourceString(319562))
+        SetGridCell(grid, 2, 0, StringTable.StringTable.GetMessageText(319548))
+        SetColumnName(GetColumnAt(GetGridColumns2(grid), 0), GetResourceString(334162))
+        DirectCast(GetColumnAt(grid.Cols, 1), C1.Win.C1FlexGrid.Column).Name = CStr(GetResourceString(334174))
+        SetColumnName(GetColumnAt(GetGridColumns2(grid), 2), StringTable.StringTable.GetMessageText(334190))
+        SetColumnName(GetColumnAt(GetGridColumns2(grid), 3), GetResourceString(334236))
+        DirectCast(GetGridColumns2(grid), C1.Win.C1FlexGrid.ColumnCollection)(4).Name = CStr(GetResourceString(334274))
+        SetColumnName(GetColumnAt(GetGridColumns2(grid), 5), GetResourceString(334322))
+        DirectCast(GetGridColumns2(grid), C1.Win.C1FlexGrid.ColumnCollection)(6).Name = CStr(GetResourceString(334354))
+
+        ' Copies each column name into its caption, so the visible headers are the resource texts
+        ' set above.
+        lastColumn = GetColumnCount(grid.Cols) - 1
+        For columnIndex As Integer = 0 To lastColumn
+            SetColumnCaption(GetColumnAt(grid.Cols, columnIndex), GetColumnName(GetColumnAt(GetGridColumns2(grid), columnIndex)))
+        Next
+
+        ' Sized after the captions are set so the widths fit the header text.
+        grid.AutoSizeCols()
+        grid = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Only changes row visibility and never changes a tick. Ticked rows are always shown. Unticked
+    ''' rows are hidden while the hide-unticked box is checked.
+    ''' </summary>
+    Private Sub CheckUncheckAllRows(sender As Object, e As EventArgs)
+        ' With no rows, lastRow is -1 and the loop does not run.
+        Dim lastRow As Integer = GetRowAddInfoCount(GetUsrRows(UctGridConvertedData)) - 1
+
+        For rowIndex As Integer = 0 To lastRow
+            ' Column 0 holds the tick. Any value that does not compare equal to True counts as
+            ' unticked.
+            If CompareObjectsEqualWhen(UctGridConvertedData(0, rowIndex).Value, True, False) Then
+                SetRowVisible(UctGridConvertedData.usrRows(rowIndex), True)
+            Else
+                SetRowVisible(UctGridConvertedData.usrRows(rowIndex), Not IsCheckBoxChecked(GetHideUntickedCheckBox(Me)))
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Throws InvalidCastException if target does not implement IDisposable, and
+    ''' NullReferenceException if it is Nothing.
+    ''' </summary>
+    Friend Shared Sub DisposeObject(target As Object)
+        DirectCast(target, IDisposable).Dispose()
+    End Sub
+
+    Friend Shared Function GetInstance() As frmImportAccruals
+        Return DefaultInstance
+    End Function
+
+    Friend Shared Function GetTypeFromHandle(handle As RuntimeTypeHandle) As Type
+        Return Type.GetTypeFromHandle(handle)
+    End Function
+
+    ''' <summary>
+    ''' These shared accessors take Object and cast with DirectCast. Passing anything other than a
+    ''' frmImportAccruals, or a value of another control type, throws InvalidCastException.
+    ''' </summary>
+    Friend Shared Sub SetUctGridConvertedData(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).UctGridConvertedData = DirectCast(value, uctGrid)
+    End Sub
+
+    Friend Shared Sub SetGrpFileDetails(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).grpFileDetails = DirectCast(value, GroupBox)
+    End Sub
+
+    Friend Shared Sub SetTxtFileToImport(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).txtFileToImport = DirectCast(value, TextBox)
+    End Sub
+
+    Friend Shared Sub SetGrpDelim(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).grpDelim = DirectCast(value, GroupBox)
+    End Sub
+
+    Friend Shared Sub SetRdoOtherDelimitation(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).rdoOtherDelimitation = DirectCast(value, RadioButton)
+    End Sub
+
+    Friend Shared Sub SetRdoSemicolonDelimitation(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).rdoSemicolonDelimitation = DirectCast(value, RadioButton)
+    End Sub
+
+    Friend Shared Sub SetTxtOtherDelimitation(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).txtOtherDelimitation = DirectCast(value, TextBox)
+    End Sub
+
+    Friend Shared Sub SetRdoTabDelimitation(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).rdoTabDelimitation = DirectCast(value, RadioButton)
+    End Sub
+
+    Friend Shared Sub SetLblFileToImport(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).lblFileToImport = DirectCast(value, Label)
+    End Sub
+
+    Friend Shared Sub SetLblDataFormat(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).lblDataFormat = DirectCast(value, Label)
+    End Sub
+
+    Friend Shared Sub SetCboDataFormat(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).cboDataFormat = DirectCast(value, ComboBox)
+    End Sub
+
+    Friend Shared Sub SetPnlBottom(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).pnlBottom = DirectCast(value, Panel)
+    End Sub
+
+    Friend Shared Sub SetBtnCancelWizard(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).btnCancelWizard = DirectCast(value, Button)
+    End Sub
+
+    Friend Shared Sub SetBtnPreviousStep(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).btnPreviousStep = DirectCast(value, Button)
+    End Sub
+
+    Friend Shared Sub SetBtnNextStep(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).btnNextStep = DirectCast(value, Button)
+    End Sub
+
+    Friend Shared Sub SetPnlDiags(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).pnlDiags = DirectCast(value, Panel)
+    End Sub
+
+    Friend Shared Sub SetGrdstats(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).grdstats = DirectCast(value, C1.Win.C1FlexGrid.C1FlexGrid)
+    End Sub
+
+    Friend Shared Sub SetPanel1(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).Panel1 = DirectCast(value, Panel)
+    End Sub
+
+    Friend Shared Sub SetChkHideUnticked(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).chkHideUnticked = DirectCast(value, CheckBox)
+    End Sub
+
+    Friend Shared Sub SetChkCheckUncheckAll(form As Object, value As Object)
+        DirectCast(form, frmImportAccruals).chkCheckUncheckAll = DirectCast(value, CheckBox)
+    End Sub
+
+    Friend Shared Function GetPnlWizardOne(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).pnlWizardOne
+    End Function
+
+    Friend Shared Function GetGrpFileDetails(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).grpFileDetails
+    End Function
+
+    ''' <summary>
+    ''' Same behaviour as SuspendPanelLayout. The call is not matched by a ResumeLayout here.
+    ''' </summary>
+    Friend Shared Sub SuspendControlLayout(control As Object)
+        DirectCast(control, Control).SuspendLayout()
+    End Sub
+
+    Friend Shared Function GetGrpDelim(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).grpDelim
+    End Function
+
+    Friend Shared Function GetPnlBottom(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).pnlBottom
+    End Function
+
+    Friend Shared Function GetPnlWizardTwo(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).pnlWizardTwo
+    End Function
+
+    Friend Shared Function GetPanel1(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).Panel1
+    End Function
+
+    Friend Shared Sub SuspendPanelLayout(control As Object)
+        DirectCast(control, Control).SuspendLayout()
+    End Sub
+
+    Friend Shared Function GetUctGridConvertedData(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).UctGridConvertedData
+    End Function
+
+    Friend Shared Function GetWindowColor() As Color
+        Return SystemColors.Window
+    End Function
+
+    Friend Shared Function GetWindowTextColor() As Color
+        Return SystemColors.WindowText
+    End Function
+
+    Friend Shared Sub SetForeColor(control As Object, value As Color)
+        DirectCast(control, Control).ForeColor = value
+    End Sub
+
+    Friend Shared Sub SetControlName(control As Object, value As Object)
+        DirectCast(control, Control).Name = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetControlSize(control As Object, value As Size)
+        DirectCast(control, Control).Size = value
+    End Sub
+
+    ''' <summary>
+    ''' Returns Object, so callers wrap it in CStr where a String is required.
+    ''' </summary>
+    Friend Shared Function GetResourceString(id As Integer) As Object
+        Return StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub SetUsrAdvanced(grid As Object, value As Object)
+        DirectCast(grid, uctGrid).usrAdvanced = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetUsrAllowColumnSort(grid As Object, value As Boolean)
+        DirectCast(grid, uctGrid).usrAllowColumnSort = value
+    End Sub
+
+    Friend Shared Sub SetUsrAllowRowDrag(grid As Object, value As Boolean)
+        DirectCast(grid, uctGrid).usrAllowRowDrag = value
+    End Sub
+
+    Friend Shared Sub SetUsrRowHeight(grid As Object, value As Integer)
+        DirectCast(grid, uctGrid).usrRowHeight = value
+    End Sub
+
+    Friend Shared Sub SetUsrScrollBars(grid As Object, value As ScrollBars)
+        DirectCast(grid, uctGrid).usrScrollBars = value
+    End Sub
+
+    Friend Shared Sub SetUsrSelectionMode(grid As Object, value As DataGridViewSelectionMode)
+        DirectCast(grid, uctGrid).usrSelectionMode = value
+    End Sub
+
+    Friend Shared Function GetControls(control As Object) As Object
+        Return DirectCast(control, Control).Controls
+    End Function
+
+    Friend Shared Sub AddControl(controls As Object, control As Object)
+        DirectCast(controls, Control.ControlCollection).Add(DirectCast(control, Control))
+    End Sub
+
+    Friend Shared Function GetBtnDefineImportFormat(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).btnDefineImportFormat
+    End Function
+
+    Friend Shared Function GetLblDataFormat(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).lblDataFormat
+    End Function
+
+    Friend Shared Function GetCboDataFormat(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).cboDataFormat
+    End Function
+
+    Friend Shared Sub SetDock(control As Object, value As DockStyle)
+        DirectCast(control, Control).Dock = value
+    End Sub
+
+    Friend Shared Sub SetLocation(control As Object, value As Point)
+        DirectCast(control, Control).Location = value
+    End Sub
+
+    Friend Shared Sub SetTabIndex(control As Object, value As Integer)
+        DirectCast(control, Control).TabIndex = value
+    End Sub
+
+    Friend Shared Function GetBtnFileToImportBrowse(form As Object) As Object
+        Return DirectCast(form, frmImportAccruals).btnFileToImportBrowse
+    End Function
+End Class
+End Namespace

@@ -1,0 +1,43 @@
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmImportMeridianStaff_API
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Try/Finally makes sure the base form releases its window handle even if disposing a
+        ' component throws.
+        Try
+            ' disposing is False when called from the finalizer, where other managed objects may
+            ' already be finalized, so the component container is disposed only on an explicit
+            ' Dispose.
+            If disposing AndAlso _components IsNot Nothing Then
+                _components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private _components As System.ComponentModel.IContainer
+
+    Friend WithEvents lvwStaff As System.Windows.Forms.ListView
+    Friend WithEvents ofdMain As System.Windows.Forms.OpenFileDialog
+
+    Private _selectedPayGroup As clGroups.clPayGroup
+    Private _isImporting As Boolean
+    Private ExtraColumn As Integer
+    Private _extraText As String
+    Private _appSettings As clGarviDexSettings
+    Private _globalSettings As clGlobalSettings
+    Private _bulkImportAudit As clsBulkStaffFileImportAudit
+    ''' <summary>
+    ''' Because it is Shared, the class holds this one reference rather than each instance holding
+    ''' its own.
+    ''' </summary>
+    Private Shared _defaultInstance As frmImportMeridianStaff_API 'Singleton instanciation
+
+End Class
+End Namespace

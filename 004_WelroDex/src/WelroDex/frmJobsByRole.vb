@@ -1,0 +1,56 @@
+Imports System.ServiceModel
+Imports C1.C1Pdf
+Imports C1.Win.C1FlexGrid
+Imports WelroDex.ObsaTo
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmJobsByRole
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' Managed components are released only on an explicit Dispose; on the finalizer path
+            ' (disposing False) they may already have been finalized.
+            If disposing Then
+                ' _components may never have been created, so it is checked before use.
+                If Not (Me._components Is Nothing) Then
+                    Me._components.Dispose()
+                End If
+            End If
+        Finally
+            ' Runs in Finally so the base form is always disposed, even if disposing the component
+            ' container throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private _components As System.ComponentModel.IContainer
+
+    Friend WithEvents chkShowStaffNames As System.Windows.Forms.CheckBox
+    Friend WithEvents chkswaproleanddept As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowTimeSheetCols As System.Windows.Forms.CheckBox
+
+    Dim _exportGrid As C1.Win.C1FlexGrid.C1FlexGrid
+    Dim dirty As Boolean
+    ''' <summary>
+    ''' SortedList keeps entries ordered by key and throws on Add of a duplicate key, so each key
+    ''' maps to exactly one list.
+    ''' </summary>
+    Dim SubmittedBySite As SortedList(Of String, List(Of clSubmitted))
+    Dim ColumnNames As List(Of String)
+
+    Dim SiteNames As SortedList(Of String, String)
+    Dim _nestedSettings As SortedList(Of String, SortedList(Of String, String))
+    Dim _staffByName As SortedList(Of String, clStaff)
+    Dim _extendedStaffByName As SortedList(Of String, clStaffExt)
+    Dim JobsTable As DataTable
+    Dim TableMissing As Boolean
+
+    Dim _allowancesByKey As SortedList(Of String, clSiteSettings.clAllowances)
+    Dim departments As SortedList(Of String, clDepartments)
+    Dim _globalSettingsByKey As SortedList(Of String, clGlobalSettings)
+End Class
+End Namespace

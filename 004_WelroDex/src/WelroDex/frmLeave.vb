@@ -1,0 +1,181 @@
+Imports WelroDex.clsLeaveDates
+Imports ObsaTo
+
+Namespace WelroDex
+Partial Public Class frmLeave
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents PrintDoc As System.Drawing.Printing.PrintDocument
+    Public WithEvents ChkBooked As System.Windows.Forms.CheckBox
+    Public WithEvents chkShowPendingApproval As System.Windows.Forms.CheckBox
+
+    Public Sub LoadLeaveDates(ByVal Staff As clStaff, ByVal FormObj As Form, ByVal ForYear As String, ByVal LockFile As Boolean)
+        _comodMain.LoadLeaveDates(Staff, FormObj, ForYear, LockFile, True)
+        ' The requests tab is kept only when the site is live.
+        If IsSportalSiteLive(GetSportalSiteCode()) Then
+            LoadRequestsGrid()
+        Else
+            TabControl1.TabPages.Remove(tpRequests)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' This returns Nothing here; a subclass can supply the grid for the other requests.
+    ''' </summary>
+    Protected Overridable Function GetNewLookBookedLeaveRequestsGrid() As C1.Win.C1FlexGrid.C1FlexGrid
+
+        Return Nothing
+
+    End Function
+
+    Public Function GetLeaveCollisions(ByVal FromDate As Date, ByVal ToDate As Date, ByVal ExcludeStaffCode As String) As SortedList(Of String, List(Of Date))
+
+        Dim Ret As New SortedList(Of String, List(Of Date))
+
+        Dim lstLeaveDates As List(Of clsLeaveDate)
+        lstLeaveDates = _comodMain.gLeaveDates.getLeaveFromDates(FromDate, ToDate)
+
+        'now loop through all the leave dates within the date range
+        For iLoop = 0 To lstLeaveDates.Count - 1
+            Dim dtDateofLeave As Date = lstLeaveDates(iLoop).getDateOfLeave.Date
+            Dim sStaffCode As String = lstLeaveDates(iLoop).getStaffCode
+
+            'if Staff has leave split against leave on this date they have a collision check
+            If lstLeaveDates(iLoop).getSplitCount > 0 Then
+                ' Results are keyed by staff code, and each date is listed once per staff. For
+                ' example, two split entries for the same staff on the same day give one date.
+                If Not Ret.ContainsKey(sStaffCode) Then Ret.Add(sStaffCode, New List(Of Date))
+                If Not Ret(sStaffCode).Contains(dtDateofLeave) Then Ret(sStaffCode).Add(dtDateofLeave)
+            End If
+        Next
+
+        Return Ret
+
+    End Function
+
+    Public Sub LoadRequestsGrid(Optional ByVal OverRideCode As String = "")
+
+        Dim StaffCodes As New List(Of String)
+
+        ' An override code replaces all of the states taken from the checkboxes with that single
+        ' value.
+        If OverRideCode = "" Then
+            ' While a capture is in progress, every state is requested whatever the checkboxes
+            ' show.
+            If AppSettings.ControlHelpers.CaptureInProgress OrElse chkApproved.Checked Then StaffCodes.Add(StringTable.StringTable.GetMessageText(67422))
+            If AppSettings.ControlHelpers.CaptureInProgress OrElse chkShowPendingApproval.Checked Then StaffCodes.Add(StringTable.StringTable.GetMessageText(52328))
+            If AppSettings.ControlHelpers.CaptureInProgress OrElse ChkBooked.Checked Then StaffCodes.Add(StringTable.StringTable.GetMessageText(23612))
+            If AppSettings.ControlHelpers.CaptureInProgress OrElse chkDeclined.Checked Then StaffCodes.Add(StringTable.StringTable.GetMessageText(23586))
+
+            ' With no state ticked, two boxes are ticked and a fixed pair of states is loaded, so
+            ' the query never goes out empty.
+            If StaffCodes.Count = 0 Then
+                chkApproved.Checked = True
+                chkShowPendingApproval.Checked = True
+                StaffCodes.Add(StringTable.StringTable.GetMessageText(52328))
+                StaffCodes.Add(StringTable.StringTable.GetMessageText(770258))
+            End If
+        Else
+            StaffCodes.Clear()
+            StaffCodes.Add(OverRideCode)
+        End If
+
+        Dim dtRequests As DataTable = modSportal.Get_LeaveRequestsFromSportal(StaffCodes, False, False, False)
+
+        Dim CurrentRow As Integer
+        Dim StaffCode As String
+
+        ' Walk backwards so that RemoveAt does not shift the rows still to be checked.
+        For CurrentRow = dtRequests.Rows.Count - 1 To 0 Step -1
+
+            StaffCode = dtRequests.Rows(CurrentRow)("StaffCode")
+
+            'if not what we are lookin for - remove it
+            If App.RosterHelpers.CurrentStaff.IndexOf(StaffCode, False) = -1 Then
+                dtRequests.Rows.RemoveAt(CurrentRow)
+            End If
+
+        Next CurrentRow
+
+        If RowCount < 0 Then
+            RowCount = GetLeaveCountLimit(GetSportalSiteCode())
+            btnShowCollisions.Visible = (RowCount > 0)
+
+            If dtRequests Is Nothing = False AndAlso dtRequests.Rows.Count > 0 Then
+
+                Dim LeaveCollisions As New SortedList(Of String, SortedList(Of String, List(Of Date)))
+
+                Dim obj As Object
+                For Each obj In dtRequests.Rows
+                    Dim dtFrom As Date
+                    dtFrom = M.GetDateValue(obj("From"))
+                    Dim dtTo As Date
+                    dtTo = M.GetDateValue(obj("To"))
+                    Dim sKey As String = obj(StringTable.StringTable.GetMessageText(67428))
+                    Dim sStaffCode As String = obj("StaffCode")
+                    Dim StaffCollisions As SortedList(Of String, List(Of Date)) = GetLeaveCollisions(dtFrom, dtTo, sStaffCode)
+                    If StaffCollisions.Count > 0 Then
+                        ' Only the first row with a given key stores its collisions; later rows
+                        ' with the same key are ignored.
+                        If Not LeaveCollisions.ContainsKey(sKey) Then LeaveCollisions.Add(sKey, StaffCollisions)
+                    End If
+                Next
+
+                btnShowCollisions.Tag = LeaveCollisions
+                btnShowCollisions.Visible = True
+
+            End If
+        End If
+
+        Dim State As String
+
+        If AppSettings.ControlHelpers.CaptureInProgress Then
+            ' The copy is taken before any removal, so both tables start with the same rows at the
+            ' same indexes.
+            Dim dtOtherRequests As DataTable = dtRequests.Copy()
+            Dim RequestStates As List(Of String) = New String() {StringTable.StringTable.GetMessageText(52328), StringTable.StringTable.GetMessageText(67422)}.ToList
+
+            Dim RowIndex As Integer
+            ' Going backwards keeps the indexes below RowIndex the same in both tables. Each row
+            ' ends up in exactly one of them: the two listed states stay in dtRequests and every
+            ' other state goes to dtOtherRequests.
+            For RowIndex = dtRequests.Rows.Count - 1 To 0 Step -1
+                State = dtRequests.Rows(RowIndex)(StringTable.StringTable.GetMessageText(67392))
+                If RequestStates.Contains(State) Then
+                    dtOtherRequests.Rows.RemoveAt(RowIndex)
+                Else
+                    dtRequests.Rows.RemoveAt(RowIndex)
+                End If
+            Next RowIndex
+
+            Call FormatGridAsLeaveRequestGrid(grdRequests, dtRequests)
+            Call FormatGridAsLeaveRequestGrid(Me.GetNewLookBookedLeaveRequestsGrid(), dtOtherRequests)
+        Else
+            Call FormatGridAsLeaveRequestGrid(grdRequests, dtRequests)
+        End If
+
+        If dtRequests Is Nothing = False AndAlso dtRequests.Rows.Count > 0 Then
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(770266), MsgBoxStyle.OkOnly, Nothing)
+        End If
+
+    End Sub
+
+    Private Sub FormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        If ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then Exit Sub
+
+        Control.CheckForIllegalCrossThreadCalls = False
+        CurrentPage = Me.Top
+        PageCount = Me.Left
+        ' The form is parked off screen while loading, after its Top and Left are saved.
+        Me.Top = -10000
+        Me.Left = -10000
+
+        ' The start date is one day before the first unsubmitted date.
+        dtLeaveFrom.Value = DateAdd(DateInterval.Day, -1, App.RosterHelpers.FindFirstUnsubmittedDate())
+
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,44 @@
+Option Strict Off
+
+Imports ObsaTo.Core
+Imports ObsaTo.Common
+Imports ObsaTo.Clock
+Imports ObsaTo.Misc
+Imports ObsaTo.Logging
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmNewLookClockListForRoster
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' When disposing is False the call comes from the finalizer, so managed objects such
+            ' as the component list must not be touched.
+            If disposing Then
+                ' The container stays Nothing if it was never assigned, so it is checked before
+                ' disposal.
+                If Not (components Is Nothing) Then
+                    components.Dispose()
+                End If
+            End If
+        Finally
+            ' Runs in Finally so the base form still releases its window handle and child controls
+            ' even when disposing the component list throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+#Region "Member Vars"
+
+    Private _displayFont As Font
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,35 @@
+Namespace WelroDex
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmNewLookImportAccruals
+    Inherits WelroDex.frmImportAccruals
+
+    ''' <summary>
+    ''' Holds components whose lifetime is tied to this form; Dispose releases them together.
+    ''' </summary>
+    Private _components As System.ComponentModel.IContainer
+    Friend WithEvents nssMain As WelroDex.NewLookControls.MainSplitContainer
+    Friend WithEvents nlgrpFileDetails As System.Windows.Forms.GroupBox
+    Friend WithEvents nlProgress As WelroDex.NewProgressBar
+    Friend WithEvents nlchkShowImportRowsOnly As WelroDex.NewCheckBox
+    Friend WithEvents nlgrdStats As WelroDex.NewFlexGrid
+    Friend WithEvents nlbtnDefineImportFormat As WelroDex.NewButton
+    Private _formLoaded As Boolean
+    Private Shared _defaultInstance As frmNewLookImportAccruals
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' Managed components are released only on an explicit Dispose call. When disposing is
+            ' False the call comes from the finalizer, where other managed objects may already be
+            ' finalized and must not be touched.
+            If disposing AndAlso _components IsNot Nothing Then
+                _components.Dispose()
+            End If
+        Finally
+            ' This runs in Finally so the base form still releases its handle and controls even
+            ' when disposing the container throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Public Class frmNewLookImportStaff_API
+    Inherits WelroDex.frmImportStaff_API
+
+End Class
+End Namespace

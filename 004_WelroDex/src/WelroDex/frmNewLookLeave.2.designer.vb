@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmNewLookLeave
+    Inherits WelroDex.frmCombinedLeaveUnavailability
+
+End Class
+End Namespace

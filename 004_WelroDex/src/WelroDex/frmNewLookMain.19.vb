@@ -1,0 +1,26 @@
+Imports Microsoft.Win32
+Imports Renci.SshNet.Sftp
+Imports WelroDex.EarningsRuleHelper
+
+Namespace WelroDex
+Partial Public Class frmNewLookMain
+    Inherits System.Windows.Forms.Form
+
+    Private Sub HandleMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        If _comodFiles.GarviDex.CentralisedPayrollBureau Then
+            If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
+                Call HandleBureauMenuItemClick(CType(sender, MenuItem))
+                ' Leaving here keeps the standard handling below from also running for the same
+                ' bureau click.
+                Exit Sub
+            End If
+        End If
+
+        ' Resolves to the one-argument MenuItem overload; CType throws if sender is not a
+        ' MenuItem.
+        Call HandleMenuItemClick(CType(sender, MenuItem))
+    End Sub
+
+End Class
+End Namespace

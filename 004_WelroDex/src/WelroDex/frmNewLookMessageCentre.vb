@@ -1,0 +1,118 @@
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmNewLookMessageCentre
+    Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private _components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' WithEvents lets Handles clauses in the other partial files bind to these controls. Assigning
+    ''' a new instance moves the handlers to that instance.
+    ''' </summary>
+    Friend WithEvents NewTitleBar1 As NewTitleBar
+    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
+    Friend WithEvents scmain As System.Windows.Forms.SplitContainer
+    Friend WithEvents pnlDepartments As System.Windows.Forms.Panel
+    Friend WithEvents pnlBottom As System.Windows.Forms.Panel
+    Friend WithEvents nlchkSelAllorNone As WelroDex.NewCheckBox
+    Friend WithEvents nlGrdStaff As WelroDex.NewFlexGrid
+    Friend WithEvents pnlmsg As System.Windows.Forms.Panel
+    Friend WithEvents pnlReplyTo As System.Windows.Forms.Panel
+    Friend WithEvents pnlCosts As System.Windows.Forms.Panel
+    Friend WithEvents nltxtFromEmail As WelroDex.NewTextBox
+    Friend WithEvents nlchkReadReceipt As WelroDex.NewCheckBox
+    Friend WithEvents nlPnlAttach As System.Windows.Forms.Panel
+    Friend WithEvents nltxtEmailSubject As WelroDex.NewTextBox
+    Friend WithEvents lblTotCost As WelroDex.NewLabel
+    Friend WithEvents lblMsgCount As WelroDex.NewLabel
+    Friend WithEvents lblMsgLen As WelroDex.NewLabel
+    Friend WithEvents nllblSMS As WelroDex.NewLabel
+    Friend WithEvents nbtsend As WelroDex.NewButton
+    Friend WithEvents nbtCancel As WelroDex.NewButton
+    Friend WithEvents nllblCount As WelroDex.NewLabel
+    Friend WithEvents MessageBodyTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MessagesSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents scClockingNote As System.Windows.Forms.SplitContainer
+    Friend WithEvents NoteTopPanel As System.Windows.Forms.Panel
+    Friend WithEvents btnDelNote As WelroDex.NewButton
+    Friend WithEvents chkReqEmpConfirm As WelroDex.NewCheckBox
+    Friend WithEvents txtNotes As System.Windows.Forms.TextBox
+    Friend WithEvents dtClockNoteEnd As WelroDex.NewDateTimePicker
+    Friend WithEvents NewLabel9 As WelroDex.NewLabel
+    Friend WithEvents dtClockNoteStart As WelroDex.NewDateTimePicker
+    Friend WithEvents lvwNotes As WelroDex.NewListView
+    Friend WithEvents Info As System.Windows.Forms.ColumnHeader
+    Friend WithEvents btnNewNote As WelroDex.NewButton
+    Friend WithEvents pnlClockNotesTo As System.Windows.Forms.Panel
+    Friend WithEvents rdNoteToDepartment As WelroDex.NewRadioButton
+    Friend WithEvents rdNoteToStaff As WelroDex.NewRadioButton
+    Friend WithEvents txtclocknote As System.Windows.Forms.TextBox
+    Friend WithEvents btneditclocknote As WelroDex.NewButton
+    Friend WithEvents pnlclocknotesmsgarea As System.Windows.Forms.Panel
+    Friend WithEvents pnlsportnotedesc As System.Windows.Forms.Panel
+    Friend WithEvents txtPortalNoteTitle As WelroDex.NewTextBox
+    Friend WithEvents NewLabel12 As WelroDex.NewLabel
+    Friend WithEvents rdBulkEmail As WelroDex.NewRadioButton
+    Friend WithEvents rdSingleEmail As WelroDex.NewRadioButton
+    Friend WithEvents nlchkSendTomobiles As WelroDex.NewCheckBox
+
+    Private _batchStarted As Boolean
+    Private _selectedStaff As clStaff
+    ''' <summary>
+    ''' These collections have no initialiser and stay Nothing until assigned. Calling a member
+    ''' before that raises NullReferenceException.
+    ''' </summary>
+    Private _attachmentPaths As List(Of String)
+    ''' <summary>
+    ''' Public, so code outside the form can read it.
+    ''' </summary>
+    Public retCancelled As Boolean
+    Private _selectedNoteIndex As Integer
+    Private _excludedNoteTypes As List(Of String)
+    Private _emailAddresses As List(Of String)
+    Private _departmentList As List(Of String)
+    Private _deptNoteNames As List(Of String)
+    Private _activePortalUsers As List(Of String)
+    ''' <summary>
+    ''' SortedList keeps its keys sorted. Add with a key already present throws ArgumentException,
+    ''' so duplicates must be checked first or written through the indexer.
+    ''' </summary>
+    Private _groupedCodes As SortedList(Of String, List(Of String))
+    Private _filterText As String
+    Private _attachmentFolder As String
+    Private _lastTabIndex As Integer
+    Private _staffTable As DataTable
+    Private _departmentTable As DataTable
+    Private _departmentGroups As SortedList(Of String, List(Of String))
+    Private _sqlUtils As Utils
+    Private _activeNote As ObsaTo.Core.Notes
+    Private _currentNotes As ObsaTo.Core.Notes
+    ''' <summary>
+    ''' Shared, so one reference is held for the whole type rather than per form instance.
+    ''' </summary>
+    Private Shared _defaultInstance As frmNewLookMessageCentre
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Try/Finally makes sure the base form is disposed even when disposing the component
+        ' container throws. Without it, window handles and child controls would be left
+        ' undisposed.
+        Try
+            ' Managed components are released only when disposing is True. On the finalizer path
+            ' they may already be finalized and must not be touched.
+            If disposing Then
+                ' The container can be Nothing when the form holds no designer components, so it
+                ' is checked before use.
+                If _components IsNot Nothing Then
+                    _components.Dispose()
+                End If
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmNewLookPortalSetup
+    Inherits frmPortalSetup
+
+End Class
+End Namespace

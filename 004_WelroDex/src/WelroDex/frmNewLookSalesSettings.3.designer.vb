@@ -1,0 +1,7 @@
+Namespace WelroDex
+Partial Class frmNewLookSalesSettings
+    Inherits frmSalesSettings
+
+    Friend WithEvents NewLabel2 As NewLabel
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace WelroDex
+Partial Class frmNewLookSalesSettings
+    Inherits frmSalesSettings
+End Class
+End Namespace

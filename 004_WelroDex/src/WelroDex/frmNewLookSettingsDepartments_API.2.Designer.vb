@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmNewLookSettingsDepartments_API
+    Inherits frmDepartments_API
+
+End Class
+End Namespace

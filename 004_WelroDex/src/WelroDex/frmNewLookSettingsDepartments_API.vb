@@ -1,0 +1,41 @@
+Imports ObsaTo
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmNewLookSettingsDepartments_API
+    Inherits frmDepartments_API
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' Components are released only on an explicit Dispose call, not during finalization,
+            ' when other managed objects may already be gone.
+            If disposing AndAlso _components IsNot Nothing Then
+                _components.Dispose()
+            End If
+        Finally
+            ' Runs in Finally so the base form still cleans up even if disposing the component
+            ' list throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private _components As System.ComponentModel.IContainer
+
+    Friend WithEvents UpButton As NewButton
+
+#Region "Variables"
+
+    Private _importAllowed As Boolean
+
+    ''' <summary>
+    ''' Shared, so a single value is held for every window of this type rather than one per form.
+    ''' </summary>
+    Private Shared _currentInstance As frmNewLookSettingsDepartments_API
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmNewLookSettingsLeave
+    Inherits WelroDex.frmSportalLeaveRequestRestrictions
+
+End Class
+End Namespace

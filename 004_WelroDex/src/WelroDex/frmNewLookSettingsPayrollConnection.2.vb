@@ -1,0 +1,16 @@
+Namespace WelroDex
+Partial Class frmNewLookSettingsPayrollConnection
+    Inherits frmSettingsDB
+
+    '*TitleBar_Start*
+    '*TitleBar_End*
+
+    Private Sub UpdateControlVisibility()
+        ' Each panel shows only while the side menu value equals its section text; any other value
+        ' hides all three.
+        nlpCredentials.Visible = (DirectCast(GetMainSection(Me), ClientControls.ButtonListPanel)(False) = StringTable.StringTable.GetMessageText(937224))
+        nlpCompanyFiles.Visible = (DirectCast(GetMainSection(Me), ClientControls.ButtonListPanel)(False) = ConnectionStateStore.ResourceText)
+        nlpOptions.Visible = (DirectCast(GetMainSection(Me), ClientControls.ButtonListPanel)(False) = StringTable.StringTable.GetMessageText(289208))
+    End Sub
+End Class
+End Namespace

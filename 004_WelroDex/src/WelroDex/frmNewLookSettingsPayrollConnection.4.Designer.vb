@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmNewLookSettingsPayrollConnection
+    Inherits WelroDex.frmSettingsDB
+
+End Class
+End Namespace

@@ -1,0 +1,42 @@
+Option Strict Off
+Option Explicit On
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Public Class frmNewLookSettingsTimesheets
+    Inherits System.Windows.Forms.Form
+    ''' <summary>
+    ''' Both settings fields are declared without an initializer, so they are Nothing until code
+    ''' assigns them.
+    ''' </summary>
+    Dim LoadedUserSettings As ObsaTo.Core.UserSettings
+    Dim PendingUserSettings As ObsaTo.Core.UserSettings
+
+    ''' <summary>
+    ''' The debugger steps over this method because of this attribute.
+    ''' </summary>
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' When disposing is False the call comes from the finalizer, and other managed objects
+            ' may already be finalized, so the components are released only on an explicit
+            ' Dispose.
+            If disposing Then
+                ' _components stays Nothing when the designer added no components, so this check
+                ' avoids a NullReferenceException.
+                If Not _components Is Nothing Then
+                    _components.Dispose()
+                End If
+            End If
+        Finally
+            ' This runs in Finally so the base form still releases its window handle even if
+            ' disposing a component throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private _components As System.ComponentModel.IContainer
+
+End Class
+End Namespace

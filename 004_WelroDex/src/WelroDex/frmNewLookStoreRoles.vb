@@ -1,0 +1,23 @@
+Namespace WelroDex
+Public Class frmNewLookStoreRoles
+
+    Private Sub nlbtImport_Click(sender As Object, e As EventArgs) Handles nlbtImport.Click
+
+        Dim Temp_LSS As clGarviDexSettings = _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
+
+        ' Global settings are reread before the copy below is taken for the import dialog.
+        _comodSerialise.ReadGlobalSettings(Me, False, True, True, False)
+
+        Dim Temp_GSS As clGlobalSettings = _comodMain.Clone(Of clGlobalSettings)(_comodFiles.GlobalSettings)
+
+        ' Anything but OK skips the reload.
+        If New frmNewLookImportDepartmentsAndRoles(False, False, Temp_LSS, Temp_GSS.MYOB).ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
+
+        CallShown()
+
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,7 @@
+Namespace WelroDex
+Partial Public Class frmNewLookSurveySettings
+    Inherits frmSurveySettings
+
+End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmNewLookSurveySettings
+    Inherits frmSurveySettings
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmNewLookViewTimesheetCal
+    Inherits WelroDex.frmViewTimesheet
+
+End Class
+End Namespace

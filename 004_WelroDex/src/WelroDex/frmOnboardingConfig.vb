@@ -1,0 +1,62 @@
+Imports WelroDex.BridaToAPI_BETA
+Imports WelroDex.ObsaTo
+Imports WelroDex.Staff_OnBoarding.clSuperFundInfo
+Imports WelroDex.Staff_OnBoarding
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmOnboardingConfig
+    Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private _components As System.ComponentModel.IContainer
+
+    Dim _formatUtils As Utils
+    Dim _currentValue As String
+
+    'Super Funds List
+    Dim _superFundList As List(Of clSuperFundInfo)
+
+    Dim _promptSections As UserPromptSections
+
+    Dim _ListOfEmailAddresses As List(Of String)
+
+    ''' <summary>
+    ''' A Boolean field starts as False, so a caller reading this after the form closes sees False
+    ''' unless code here has set it.
+    ''' </summary>
+    Public SaveIsValid As Boolean
+
+    ''' <summary>
+    ''' Like the other fields declared with Dim, this is Nothing until assigned, and so are
+    ''' _superFundList, _promptSections and _ListOfEmailAddresses. Code that runs before they are
+    ''' set must not dereference them.
+    ''' </summary>
+    Dim _refreshTimer As Timer
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' This method disposes only what is held in _components and then the base form. Fields
+        ' declared below that are not added to that container, such as _refreshTimer, are not
+        ' released here.
+        Try
+            ' Managed components are released only on an explicit Dispose call. When called from
+            ' the finalizer, disposing is False and the other managed objects may already have
+            ' been finalized, so they must not be touched.
+            If disposing Then
+                ' The container stays Nothing when the designer created no components that need
+                ' it, so it must be checked before use.
+                If Not (_components Is Nothing) Then
+                    _components.Dispose()
+                End If
+            End If
+        Finally
+            ' This sits in Finally so the base form always releases its handle and child controls,
+            ' even if disposing the component container throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+End Class
+End Namespace

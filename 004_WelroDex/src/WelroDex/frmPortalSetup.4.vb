@@ -1,0 +1,151 @@
+Namespace WelroDex
+Partial Public Class frmPortalSetup
+    Inherits System.Windows.Forms.Form
+
+    Public ReadOnly Property Okey As Object
+        Get
+            Return _okeyValue
+        End Get
+    End Property
+
+    Public ReadOnly Property Key As Object
+        Get
+            Return _keyValue
+        End Get
+    End Property
+
+    Public Property ChkDeptEmails As CheckBox
+        Get
+            Return Me.chkMultipleAuth
+        End Get
+        Set(ByVal value As CheckBox)
+            Me.chkMultipleAuth = value
+            divgrid.Visible = chkMultipleAuth.Checked
+        End Set
+    End Property
+#Region "Visibility Control"
+
+    ''' <summary>
+    ''' Must run once with InitialLoad True before any other call, since the tab lists are only
+    ''' built on that pass.
+    ''' </summary>
+    Sub SetTabView(InitialLoad As Boolean)
+
+        'remove all tabs
+        Me.TabMasterControl.TabPages.Clear()
+
+        ' Both lists hold the same TabPage objects, so the list chosen later decides which tabs
+        ' appear and in what order.
+        If InitialLoad = True Then
+            'Build the Staff Setup Tabs
+            _staffTabs = New System.Collections.Generic.List(Of TabPage)
+
+            'Build the Manager and Admin Setup Tabs
+            _adminTabs = New System.Collections.Generic.List(Of TabPage)
+
+            With _staffTabs
+                .Add(Me.tabEmployeeSetup)
+                .Add(Me.tabManagementSetup)
+                .Add(Me.tabExpressSelection)
+                .Add(Me.tabEmailDetails)
+                .Add(Me.tabMobileApp)
+                .Add(Me.TAbStaff)
+                .Add(Me.tabRestore)
+                .Add(Me.Tabconnection)
+            End With
+
+            With _adminTabs
+                .Add(Me.tabWelcome)
+                .Add(Me.tabManagementSetup)
+                .Add(Me.tabRosters)
+                .Add(Me.tabLeave)
+                .Add(Me.tabStaffNotes)
+                .Add(Me.tabEmailDetails)
+                .Add(Me.tabProcessingtypes)
+                .Add(Me.tabMobileApp)
+                .Add(Me.TAbStaff)
+                .Add(Me.tabRestore)
+                .Add(Me.Tabconnection)
+            End With
+
+            'Add Welcome Tab
+            Me.TabMasterControl.TabPages.Add(Me.tabWelcome)
+        Else
+            'Add the Staff or the Manager and Admin Tabs
+            Dim tabs As System.Collections.Generic.List(Of TabPage) = _staffTabs
+            If Me.rd_Advanced.Checked Then
+                tabs = _adminTabs
+            End If
+
+            ' Tabs are added in list order, which is the order they show; the Clear above stops
+            ' tabs from a previous mode staying on screen.
+            For Each lp In tabs
+                Me.TabMasterControl.TabPages.Add(lp)
+            Next
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Each panel's visibility mirrors one control's checked state, so call this after any of those
+    ''' controls change.
+    ''' </summary>
+    Sub HideShowElement()
+
+        'Show and Hide Element Based on check
+        MultipleListenerList_Div.Visible = Me.chkMultipleAuth.Checked
+        Email_Admin_For_Requests_Div.Visible = chkEmailAdminLeave.Checked
+        Roster_Div.Visible = rd_Yes_Roster.Checked
+        LeaveInfo_Div.Visible = rd_Yes_Allowleave.Checked
+        staffnotesemail_div.Visible = rd_Yes_StaffNotes.Checked
+        StaffNotesEmailList_Div.Visible = chkEmailStaffNotes.Checked
+        DailyStfListenerList_Div.Visible = chkMultipleAuthDailyStf.Checked
+
+    End Sub
+
+    Public Function CurrentAdminsList(SiteCode As String, NonStaff As Boolean) As DataTable
+        'build a sql statement based on whether we want staff or nonstaff
+        Dim ebutils As New ebutils
+        Dim sql As String = ""
+        Dim dtrCurrentRoster As DataTable
+        'because we want the field name to be staff name and the email address
+        sql = "SELECT staffname, thereassistuserid, STAFFEMAIL FROM ("
+        ' UNION matches columns by position, so the non-staff columns take these names; a name "A"
+        ' with ID "X1" becomes "A (X1)". UNION also drops exact duplicate rows.
+        sql &= "SELECT ThereAssistName + ' (' + thereassistuserid + ')' as staffname, thereassistuserid, STAFFEMAIL, thereassistLocation as sitecode, ADMIN as isadmin FROM Set_ThereAssist"
+        sql &= " UNION "
+        sql &= "SELECT SetSiteNon_Staff.SSNNSFullName + ' (' + SetSiteNon_Staff.SSNNSID + ')' as staffname, SetSiteNon_Staff.SSNNSID, SetSiteNon_Staff.SSNNSEmailaddress, SetSiteNon_Staff.SSNNSSite, SetSiteNon_Staff.SSNNSAdmin FROM SetSiteNon_Staff"
+        ' The site and e-mail filters below apply to both branches of the UNION.
+        sql &= ") AS siteadmins"
+        sql &= " WHERE sitecode = '" & ebutils.QuoteSqlString(Trim(SiteCode))
+        sql &= "'"
+        ' Excludes NULL and empty addresses.
+        sql &= " AND len(STAFFEMAIL) > 0"
+        If NonStaff = False Then
+            ' Leaves out administrators; a NULL admin flag counts as non-admin.
+            sql &= " AND (isadmin = 0 OR isadmin IS NULL)"
+        Else
+            ' No admin filter, so administrators are included.
+            sql &= " AND 1 = 1"
+        End If
+        sql &= " ORDER BY staffname"
+        ' The user ID gives a fixed order between rows with the same display name.
+        sql &= ", thereassistuserid"
+
+        dtrCurrentRoster = Nothing
+        Try
+            dtrCurrentRoster = ConnectDB.LoadData(sql)
+
+        Catch ex As Exception
+
+        End Try
+
+        ' Nothing is returned when LoadData throws.
+        Return dtrCurrentRoster
+
+    End Function
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,61 @@
+Imports ObsaTo
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmRGAccruals
+    Inherits frmRGBaseReport
+
+    'Required by the Windows Form Designer
+    Private Components As System.ComponentModel.IContainer
+
+    Friend WithEvents SelectionTabPage As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents SortOrderGroup As System.Windows.Forms.GroupBox
+    Friend WithEvents SurnameFirstNameRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents FirstSurnameRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents AccrualLayoutGroup As System.Windows.Forms.GroupBox
+    Friend WithEvents AccrualsAlongsideRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents AccrualsUnderRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents IncludeBookingsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowTransactionsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowTerminatedStaffCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents IncludeEstimatedCostCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowAsAtLastTimeSheetCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents AsAtDatePicker As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DateTimeSelectionPanel As System.Windows.Forms.Panel
+
+    ''' <summary>
+    ''' Each report form creates its own site and staff selection forms, so choices are not shared
+    ''' between instances.
+    ''' </summary>
+    Private _siteListSelection As New frmRGSiteListSelection
+    Private _staffSelection As New frmRGStaffSelection
+    Private AccrualTable As New DataTable
+    ''' <summary>
+    ''' Keys must be unique, since adding an existing key throws, and entries stay ordered by the
+    ''' default string comparer.
+    ''' </summary>
+    Private StaffList As New SortedList(Of String, clStaff)
+    Private LookupTexts As New SortedList(Of String, String)
+    Private GroupList As New SortedList(Of String, clGroups)
+    Private SoftSettings As New SortedList(Of String, ObsaTo.Core.GarviDexSettings)
+    Private AccrualNames As New List(Of String)
+    Private SiteFiles As New SortedList(Of String, clsSiteFiles)
+
+    Public Sub New()
+
+        ' Creates the controls declared above, which are Nothing until this call runs.
+        Me.InitializeComponent()
+
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Components stays Nothing when the designer added no non-visual components.
+        If disposing AndAlso Components IsNot Nothing Then
+            Components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,7 @@
+Namespace WelroDex
+Partial Class frmRGBaseReport
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+End Class
+End Namespace

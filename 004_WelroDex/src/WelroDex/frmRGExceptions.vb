@@ -1,0 +1,89 @@
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmRGExceptions
+    Inherits frmRGBaseReport
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents CompareTab As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents ShowGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents RosterVsClockRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents ClockVsPaidRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents RosterVsPaidRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents ThresholdLabel As System.Windows.Forms.Label
+    Friend WithEvents ThresholdTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DetailLabel As System.Windows.Forms.Label
+    Friend WithEvents OptionsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents SurnameFirstNameRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents FirstSurnameRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents DetailedCheck As uctGroupCheck
+    Friend WithEvents ShowRolesCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowDeptsCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupByPeriodCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents IncludeDollarsCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents AllRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents UseSitetimeSheetsCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents IgnoreLeaveCheck As System.Windows.Forms.CheckBox
+
+#Region "Declarations etc"
+
+    ''' <summary>
+    ''' Field initializers run when the form is constructed, before InitializeComponent, so both
+    ''' texts are looked up once per form instance.
+    ''' </summary>
+    Dim ReportTitle3 As String = StringResources2.StringTable.GetMessageText(560546)
+    Dim ReportSubtitle As String = StringResources2.StringTable.GetMessageText(560558)
+
+    'Instantiate a new instance of utils (to use its code)
+    Private SqlHelper As Utils = New Utils()
+
+    Private SiteListSelection As frmRGSiteListSelection = New frmRGSiteListSelection()
+
+    Private DateRangeOrPeriodSelection As frmRGDateRangeOrPeriodSelection = New frmRGDateRangeOrPeriodSelection()
+
+    Private StaffSelection As frmRGStaffSelection = New frmRGStaffSelection()
+
+    ''' <summary>
+    ''' SortedList keeps entries ordered by key, and adding a key that is already present throws, so
+    ''' each key may appear only once.
+    ''' </summary>
+    Private StaffByName As SortedList(Of String, clStaff) = New SortedList(Of String, clStaff)
+
+    Private ResultTable As DataTable = New DataTable
+
+    Private SelectedNames As List(Of String) = New List(Of String)
+
+    Private GroupsByName As SortedList(Of String, clGroups) = New SortedList(Of String, clGroups)
+
+    Private GroupMembers As SortedList(Of String, List(Of String)) = New SortedList(Of String, List(Of String))
+
+    ''' <summary>
+    ''' Holds RosterVsPays until something assigns another value.
+    ''' </summary>
+    Private SelectedReportType As eReportType = eReportType.RosterVsPays
+
+#End Region
+
+#Region "Setup etc."
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Dispose(False) comes from the finalizer, where managed objects must not be touched. The
+        ' components container may be Nothing.
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        ' Runs on both paths so the base form always releases its own resources.
+        MyBase.Dispose(disposing)
+    End Sub
+
+End Class
+End Namespace

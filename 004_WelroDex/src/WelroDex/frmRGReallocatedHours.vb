@@ -1,0 +1,266 @@
+Imports C1.Win.C1FlexGrid
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class frmRGReallocatedHours
+    Inherits WelroDex.frmRGBaseReport
+
+    'Required by the Component Designer
+    Private _components As System.ComponentModel.IContainer
+
+    Dim _reportId As String
+    Dim _reportTitle As String
+    Dim SqlUtils As Utils
+    Dim _siteListSelection As frmRGSiteListSelection
+    Dim _dateRangeSelection As frmRGDateRangeOrPeriodSelection
+    Dim _staffByCode As SortedList(Of String, clStaff)
+    Dim _reportTable As DataTable
+    Dim _suppressDataBinding As Boolean
+    Dim _columnNames As List(Of String)
+    Dim _siteFiles As SortedList(Of String, clsSiteFiles)
+    Private _primaryColor As Color
+    Private _secondaryColor As Color
+    Private _tertiaryColor As Color
+
+    'NOTE: The following procedure is required by the Component Designer
+    'It can be modified using the Component Designer. Do not modify it
+    'using the code editor.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (_components Is Nothing) Then
+                _components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        CType(Me.C1TabControl, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.C1TabControl.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'C1TabControl
+        '
+        Me.C1TabControl.ForeColor = System.Drawing.Color.Black
+        Me.C1TabControl.Size = New System.Drawing.Size(875, 364)
+        Me.C1TabControl.VisualStyle = CType(3, C1.Win.C1Command.VisualStyle)
+        '
+        'ReportTab
+        '
+        Me.ReportTab.Size = New System.Drawing.Size(875, 340)
+        '
+        '_pnltotals
+        '
+        Me._pnltotals.Size = New System.Drawing.Size(875, 50)
+        '
+        'frmRGReallocatedHours
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.ClientSize = New System.Drawing.Size(875, 498)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Name = "frmRGReallocatedHours"
+        Me.Text = "Reallocated Hours Report"
+        CType(Me.C1TabControl, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.C1TabControl.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Private Sub OnFormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Me.Loading = True
+
+        Me.ReportID = _reportId
+        Me.ReportTitle = _reportTitle
+
+        Dim oForm As Form = Me
+        Helpers2.SkinModule.SkinFormAndFitScreen(oForm, True)
+
+        Me.Loading = False
+
+        Me.DoNotDatabind = True
+
+        _siteListSelection.grdStaffGroups.Visible = False
+
+    End Sub
+
+    Public Overrides Sub LoadSteps()
+
+        Dim nStep As Integer
+
+        ' Each call adds these handlers again, so this must run only once per form or the handlers
+        ' fire more than once.
+        AddHandler _siteListSelection.GridSelectionChanged, AddressOf OnPeriodsLoaded
+
+        nStep = -1
+
+        'First Step
+        nStep = AddStep("Sites", "", 0, Nothing)
+
+        AddCollectorToStep(nStep, _siteListSelection, DockStyle.Fill)
+
+        'Second Step
+        nStep = AddStep("Dates", StringTable.StringTable.GetMessageText(553418), 1, Nothing)
+
+        AddCollectorToStep(nStep, _dateRangeSelection, DockStyle.Fill)
+
+        AddHandler _ReportGroup.GroupsChanged, AddressOf OnGridLoadedByName
+
+        'hook up the format headings method
+        AddHandler Me.ReportReady, AddressOf FormatHeadings
+    End Sub
+
+    Public Sub LoadPeriods()
+
+        ' Period selection is offered only when _siteListSelection(False) is 1, and the site list
+        ' is passed on only in that case.
+        If _siteListSelection(False) <> 1 Then
+            _dateRangeSelection.ShowPeriodSel = False
+            Exit Sub
+        End If
+
+        _dateRangeSelection.ShowPeriodSel = True
+        _dateRangeSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
+
+    End Sub
+
+    ''' <summary>
+    ''' Does nothing until staff groups have been selected, since there are no timeframes before
+    ''' that.
+    ''' </summary>
+    Public Sub CentralTSDateChange(ByVal Sender As System.Object, ByVal e As System.EventArgs)
+        'If form is kicked off and no staff groups selected there's no timeframes so no point in coming in
+
+        If Not _siteListSelection.grdStaffGroups(False) Then
+            Exit Sub
+        End If
+        _dateRangeSelection._dtpEndDate.Value = _siteListSelection.dtTsEndDate.Value
+        ' The start is set 13 days before the end date, so the range covers 14 days inclusive: an
+        ' end date on the 28th gives a start on the 15th.
+        _dateRangeSelection._dtpStartDate.Value = _dateRangeSelection.dtpEnd.Value.AddDays(-13)
+
+    End Sub
+
+    Public Sub LoadPeriod()
+
+        If _siteListSelection(False) = 1 Then
+            _dateRangeSelection.ShowPeriodSel = True
+        Else
+            _dateRangeSelection.ShowPeriodSel = False
+            Exit Sub
+        End If
+
+        _dateRangeSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
+    End Sub
+
+    Public Sub FormatHeadings()
+        Dim i As Integer
+        Dim sHeadingsList As List(Of String)
+        Dim sFullHeading As String
+        Dim sSecondHeading As String
+        Dim iCol As Integer
+        Dim iSecondCol As Integer
+
+        ' Headings are only reworked on an unbound grid; a bound grid is left as it is.
+        If ReportGrid.DataSource IsNot Nothing Then
+            Exit Sub
+        End If
+
+        _ReportGroup.RemoveFilterRow()
+        _ReportGroup.AllowSorting = False
+        _ReportGroup.AllowDragging = CStr(False)
+
+        ReportGrid.AllowFiltering = False
+        ReportGrid.AllowMerging = AllowMergingEnum.FixedOnly
+        ReportGrid.Rows(0).AllowMerging = True
+        ' The inserted row plus Fixed = 2 gives two heading rows, and merging row 0 joins the
+        ' shared top heading over each pair of columns.
+        ReportGrid.Rows.Insert(1)
+        ReportGrid.Rows.Fixed = 2
+        ReportGrid.Styles.Fixed.TextAlign = TextAlignEnum.CenterCenter
+
+        'Set up the columns
+        sHeadingsList = New List(Of String)
+        sHeadingsList.Add(StringTable.StringTable.GetMessageText(181262))
+        sHeadingsList.AddRange(_columnNames)
+
+        'Bring in all the groupings
+        For i = 0 To sHeadingsList.Count - 1
+            ' Each heading may own two columns, keyed by this suffix and by the one below; a key
+            ' not found gives -1 and that column is skipped.
+            sFullHeading = sHeadingsList(i) & ";Staff__ID"
+            sSecondHeading = sHeadingsList(i) & StringTable.StringTable.GetMessageText(576542)
+            iCol = ReportGrid.Cols.IndexOf(sFullHeading)
+            iSecondCol = ReportGrid.Cols.IndexOf(sSecondHeading)
+            If iCol >= 0 Then
+                ReportGrid.Rows(0)(iCol) = sHeadingsList(i)
+                ReportGrid.Rows(1)(iCol) = StringTable.StringTable.GetMessageText(217854)
+                ReportGrid.AutoSizeCol(iCol)
+            End If
+            If iSecondCol >= 0 Then
+                ReportGrid.Rows(0)(iSecondCol) = sHeadingsList(i)
+                ReportGrid.Rows(1)(iSecondCol) = StringTable.StringTable.GetMessageText(523266)
+                ReportGrid.AutoSizeCol(iSecondCol)
+            End If
+        Next
+
+    End Sub
+
+    Public Sub c1GridLoaded()
+
+        Dim lRow As Integer
+        Dim lCol As Integer
+        Dim bColumnEmpty As Boolean
+        Dim vText As Object
+        Dim sCaption As String
+        Dim lFirstCol As Integer
+        Dim iLastCol As Integer
+
+        'Skip the grouped columns, then hide each visible column that has nothing to show
+        lFirstCol = _ReportGroup.Groups.Split(","c).ToList.Count
+        iLastCol = ReportGrid.Cols.Count - 1
+        For lCol = lFirstCol To iLastCol
+            bColumnEmpty = True
+            ' Columns that are already hidden are never checked and stay hidden.
+            If ReportGrid.Cols(lCol).Visible Then
+                ' Only data rows are scanned, and group node rows are ignored. A column with no
+                ' data rows stays empty and is hidden.
+                For lRow = ReportGrid.Rows.Fixed To ReportGrid.Rows.Count - 1
+                    sCaption = ReportGrid.Cols(lCol).Caption
+                    If Not ReportGrid.Rows(lRow).IsNode Then
+                        Try
+                            If Not IsDBNull(ReportGrid(lRow, lCol)) Then
+                                vText = ReportGrid.GetData(lRow, lCol)
+                                If vText IsNot Nothing Then
+                                    ' A value equal to message 5324 counts as blank, the same as
+                                    ' null or DBNull.
+                                    If vText.ToString <> StringTable.StringTable.GetMessageText(5324) Then
+                                        bColumnEmpty = False
+                                    ElseIf Not String.IsNullOrEmpty(CStr(ReportGrid.GetData(lRow, lCol))) Then
+                                        If vText.ToString <> StringTable.StringTable.GetMessageText(5324) Then
+                                            bColumnEmpty = False
+                                        End If
+                                    End If
+                                End If
+                            End If
+                        Catch
+
+                        End Try
+
+                        If Not bColumnEmpty Then
+                            Exit For
+                        End If
+                    End If
+                Next lRow
+
+                ReportGrid.Cols(lCol).Visible = Not bColumnEmpty
+            End If
+        Next lCol
+
+    End Sub
+
+
+End Class
+End Namespace

@@ -1,0 +1,101 @@
+Imports ObsaTo.Core
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmSettingsDB
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Only release the component container when called from Dispose, not from a finalizer,
+        ' because other managed objects may already have been collected during finalization.
+        ' Components stays Nothing when no components were added to the form, hence the check.
+        If disposing AndAlso Components IsNot Nothing Then
+            Components.Dispose()
+        End If
+        ' The base call must run on every path, including when Components is Nothing, so the
+        ' form's window handle and child controls are still released.
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private Components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' These fields are WithEvents, so any method with a Handles clause on one of them follows the
+    ''' field. Assigning a new control detaches those handlers from the old control and attaches
+    ''' them to the new one, and setting the field to Nothing stops them firing.
+    ''' </summary>
+    Friend WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents OkButton As System.Windows.Forms.Button
+    Friend WithEvents MappingsButton As System.Windows.Forms.Button
+    Friend WithEvents StoresGroup As System.Windows.Forms.GroupBox
+    Friend WithEvents FilesListView As System.Windows.Forms.ListView
+    Friend WithEvents FirstColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents AllocateMyobStartPeriodCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ThirdColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents EditButton As System.Windows.Forms.Button
+    Friend WithEvents OnlyCheckHourlyOption As uctGroupOption
+    Friend WithEvents NoNegOneCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents NoUpdateOrCheckHourlyOption As uctGroupOption
+    Friend WithEvents UpdateHourlyOption As uctGroupOption
+    Friend WithEvents FourthColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents CredentialsPanel As System.Windows.Forms.Panel
+    Friend WithEvents TranslateButton As System.Windows.Forms.Button
+    Friend WithEvents DefaultTrackLabel As System.Windows.Forms.Label
+    Friend WithEvents DefaultTrackTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents RegFixButton As System.Windows.Forms.Button
+    Friend WithEvents EnterpriseRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents PremierRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents MyobIpCheck As uctGroupCheck
+    Friend WithEvents MyobIpTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MyobPasswordTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MyobPasswordLabel As System.Windows.Forms.Label
+    Friend WithEvents MyobEmailTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PromptCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents MyobEmailLabel As System.Windows.Forms.Label
+    Friend WithEvents XeroIndividuallyCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents UserIdLabel As System.Windows.Forms.Label
+    Friend WithEvents DriverComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ConnectComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents DriverLabel As System.Windows.Forms.Label
+    Friend WithEvents ConnectLabel As System.Windows.Forms.Label
+    Friend WithEvents UserIdTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PasswordLabel As System.Windows.Forms.Label
+    Friend WithEvents PasswordTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MyobRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents MaxTimeoutMyobCheck As uctGroupCheck
+    Friend WithEvents SecondsBeforeTimeoutLabel As System.Windows.Forms.Label
+    Friend WithEvents JobCostingCheck As uctGroupCheck
+    Friend WithEvents ByRoleRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents ByDepartmentRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents TimesheetStatusComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents TimesheetStatusLabel As System.Windows.Forms.Label
+    Friend WithEvents TimesheetColumnOrderButton As System.Windows.Forms.Button
+    Friend WithEvents XeroFullManualCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents XeroManualCheck As uctGroupCheck
+    Friend WithEvents StoreCredentialsGloballyCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents UnlinkApiButton As System.Windows.Forms.Button
+    Friend WithEvents JobTypeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ByRoleCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ByDepartmentCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents EnableServiceItemsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents chkEnableSuppliers As System.Windows.Forms.CheckBox
+    Friend WithEvents SplitTimesheetBatchesCheck As uctGroupCheck
+    Friend WithEvents FirstLabel As System.Windows.Forms.Label
+    Friend WithEvents SplitTimesheetBatchesUpDown As System.Windows.Forms.NumericUpDown
+
+    Private StoredUserSettings As UserSettings
+    Private PendingUserSettings As UserSettings
+
+    Private StoredMappings As Mappings
+    Private PendingMappings As Mappings
+
+    Private PrimaryParallel As Parallel
+    Private SecondaryParallel As Parallel
+
+    Public mPayrollFormat As enmPayrollFormat
+    Public mMappings As clGlobalSettings
+End Class
+End Namespace

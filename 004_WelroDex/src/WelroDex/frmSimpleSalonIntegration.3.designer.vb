@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class frmSimpleSalonIntegration
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace

@@ -1,0 +1,67 @@
+Imports ObsaTo.Core
+
+Namespace WelroDex
+Partial Public Class frmStaffEdit_API
+    Inherits Form
+
+    Partial Friend NotInheritable Class ApiSaveState
+        Public FlareId As Long
+        Public Created As Boolean
+        Public ErrorMessage As String
+        Public Message As String
+        Public Context As frmStaffEdit_API.ApiLookupState
+
+        Friend Sub RunOnboardingSteps()
+            ' Staff records change and the list is saved only when BeginFlareOnboarding returns
+            ' True. Otherwise nothing is changed or written.
+            If _comodMain.BridaToAPIv2_0.BeginFlareOnboarding(_comodMain.UseFlareSandbox, Context.OwnerForm._siteKey, Context.OriginalStaff.Items(Context.StaffIndex).Code, Context.OriginalStaff.Items(Context.StaffIndex).FirstName, Context.OriginalStaff.Items(Context.StaffIndex).Surname, Context.OriginalStaff.Items(Context.StaffIndex).Email, Context.OwnerForm.GetFlareEmploymentBasis(), _comodFiles.GarviDex.FinishOnboardingAndSendWelcomeEmail, FlareId, Created, ErrorMessage, Message) Then
+                ' These changes go to the OriginalStaff item, not EditedStaff, and only under the
+                ' current site's key.
+                Context.OriginalStaff.Items(Context.StaffIndex).SiteInfo(Context.OwnerForm._siteKey).FlareId = FlareId
+                Context.OriginalStaff.Items(Context.StaffIndex).SiteInfo(Context.OwnerForm._siteKey).Onboarding = OnboardingStatus.ONBOARDED
+                ' The save comes after both site fields are set, so the written list includes
+                ' them.
+                _comodSerialise.WriteStaffAPI2_0(Context.OwnerForm, Context.OwnerForm._siteKey, False, Context.EditedStaff, Context.OriginalStaff, True, True)
+            End If
+        End Sub
+    End Class
+
+    Friend NotInheritable Class ApiMessageState
+        Public FlareId As Long
+        Public Created As Boolean
+        Public ErrorMessage As String
+        Public StatusMessage As String
+        Public Context As frmStaffEdit_API.ApiLookupState
+
+        ''' <summary>
+        ''' Context is not copied, so a copy has no Context until one is assigned, and must get one
+        ''' before RunNonPayrollOnboarding. Passing Nothing leaves every field at its default.
+        ''' </summary>
+        Public Sub New(other As frmStaffEdit_API.ApiMessageState)
+            If other Is Nothing Then
+                Return
+            End If
+            FlareId = other.FlareId
+            Created = other.Created
+            ErrorMessage = other.ErrorMessage
+            StatusMessage = other.StatusMessage
+        End Sub
+
+        Friend Sub RunNonPayrollOnboarding()
+            If _comodMain.BridaToAPIv2_0.BeginFlareOnboarding(_comodMain.UseFlareSandbox, Context.OwnerForm._siteKey, Context.OriginalStaff.Items(Context.StaffIndex).Code, Context.OriginalStaff.Items(Context.StaffIndex).FirstName, Context.OriginalStaff.Items(Context.StaffIndex).Surname, Context.OriginalStaff.Items(Context.StaffIndex).Email, Context.OwnerForm.GetFlareEmploymentBasis(), _comodFiles.GarviDex.FinishOnboardingAndSendWelcomeEmail, FlareId, Created, ErrorMessage, StatusMessage) Then
+                ' The non-payroll flag is cleared along with the onboarding fields, so one save
+                ' stores all three.
+                Context.OriginalStaff.Items(Context.StaffIndex).IsNonPayroll = False
+                Context.OriginalStaff.Items(Context.StaffIndex).SiteInfo(Context.OwnerForm._siteKey).FlareId = FlareId
+                Context.OriginalStaff.Items(Context.StaffIndex).SiteInfo(Context.OwnerForm._siteKey).Onboarding = OnboardingStatus.ONBOARDED
+                _comodSerialise.WriteStaffAPI2_0(Context.OwnerForm, Context.OwnerForm._siteKey, False, Context.EditedStaff, Context.OriginalStaff, True, True)
+            End If
+        End Sub
+    End Class
+
+    Public Interface iParent
+        Function ExtCheckUpdateOK(FullSiteName As String, FullName As String, Creating As Boolean) As String
+    End Interface
+
+End Class
+End Namespace

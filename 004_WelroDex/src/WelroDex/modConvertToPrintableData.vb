@@ -1,0 +1,304 @@
+Option Explicit On
+
+Imports C1.C1Pdf
+Imports System.Drawing.Printing
+Imports WelroDex.modPrint
+Imports C1.C1Preview
+Imports System.Reflection
+Imports System.Web
+Namespace WelroDex
+Partial Public Module modConvertToPrintableData
+
+    ''' <summary>
+    ''' Builds the printable timesheet from a copy of the submitted data. The body is split by pay
+    ''' group, department, both or neither. Notes, rate changes and terminations sections are put in
+    ''' front of it.
+    ''' </summary>
+    Public Function ConvertSubmittedTimesheetData(ByVal Form As System.Windows.Forms.Form, ByVal stfUse As clStaff, ByVal StartDate As Date, ByVal useSubmit As clSubmitted, ByVal SendByPayGroup As Boolean, ByVal FormatForPayroll As Boolean, ByVal ForExport As Boolean, ByVal IncludeFinancials As Boolean, ByVal ForBeldalia As Boolean, ByVal ShowSurnameLast As Boolean, ByVal FullSiteName As String, ByVal AllowedToViewFinancials As Boolean, ByVal ShowOntimesheetEvenIfMarkedNotTo As Boolean, ByVal PutTotalColumnsFirst As Boolean, _
+                                                     Optional printNotes As Boolean = True, Optional override2PagesWide As Boolean = False, Optional ByVal ByDepartment As Boolean = False, Optional ByVal ShowPayrollCode As Boolean = False, Optional ByVal SortByPayrollCode As Boolean = False, Optional ByVal ForcePayGroup As Boolean = False) As clPrintData
+
+        'For this routine, can assume that every clWeeklyWages row is a timesheet line with hours
+        Dim useGroup As clGroups.clPayGroup = _comodFiles.Groups.GetPayGroupAt(StartDate)
+        ' Sorting and every section build use this copy, so the caller's useSubmit keeps its row
+        ' order.
+        Dim newSubmit As clSubmitted = Clone(useSubmit)
+        'make copy so can sort
+        Dim usingDepartments As Boolean = (_comodFiles.GarviDex.ShowDepartmentsSeparatelyOnTimesheet OrElse ByDepartment) AndAlso _comodFiles.GarviDex.Departments.Count > 0
+        Dim strPayGroup As String
+
+        Dim stblWages As clPrintData.SectionDetail
+        Dim stblDept As clPrintData.SectionDetail
+        Dim stblGroup As clPrintData.SectionDetail
+        Dim stblDeptGroup As clPrintData.SectionDetail
+        Dim stblDeptNotes As clPrintData.SectionDetail
+        Dim stblTerms As clPrintData.SectionDetail
+        Dim stblNotes As clPrintData.SectionDetail
+        Dim strNotFoundStaffCodes As List(Of String)
+
+        Dim deptIndex As Int32
+        Dim grpIndex As Int32
+
+        ' Options are read before the sort because the sort below takes its first-name ordering
+        ' from LocOpts.SortTimesheetsbyFirst.
+        _comodSerialise.ReadLocOpts(Form, "", "")
+
+        '-------------------------------------
+        'Sort so that it is sorted in assigned rate order
+        newSubmit.Rows.Sort(stfUse, False, ShowSurnameLast, Not _comodFiles.LocOpts.SortTimesheetsbyFirst, False)
+
+        ConvertSubmittedTimesheetData = New clPrintData
+
+        ' The end date is inclusive, so a weekly sheet adds 6 days and a fortnightly one adds 13.
+        ' A fortnight starting on 1 March ends on 14 March.
+        strPayGroup = RES_Timesheet & " " & Format(StartDate, "dd MMMM, yyyy") & " to " & Format(StartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "dd MMMM, yyyy")
+        strNotFoundStaffCodes = New List(Of String)
+
+        '-------------------------------------
+        'Main body section
+        If SendByPayGroup Then
+            If usingDepartments Then
+                For deptIndex = 0 To _comodFiles.GarviDex.Departments.Count - 1
+                    For grpIndex = 0 To useGroup.Groups.Count - 1
+                        ' The same strNotFoundStaffCodes list is passed to every section build, so
+                        ' it gathers codes across all departments and groups.
+                        stblDeptGroup = BuildTimesheetSection(Form, useGroup, stfUse, StartDate, newSubmit, _
+                                                              _comodFiles.GarviDex.Departments(deptIndex).Name & " - " & useGroup.Groups(grpIndex).Name & strPayGroup, useGroup.Groups(grpIndex).Name, _
+                                                              True, FormatForPayroll, ForExport, _comodFiles.GarviDex.Departments(deptIndex).Name, IncludeFinancials, ForBeldalia, AllowedToViewFinancials, ShowOntimesheetEvenIfMarkedNotTo, True, _
+                                                              PutTotalColumnsFirst, ShowPayrollCode, SortByPayrollCode, strNotFoundStaffCodes, False)
+                        ' Timesheet sections are made two pages wide unless override2PagesWide is
+                        ' set, in which case the built value is left alone.
+                        If Not override2PagesWide Then stblDeptGroup.TwoPagesWide = True
+                        FormatSubmittedTimesheetPrintSection(newSubmit, stblDeptGroup, FormatForPayroll, IncludeFinancials, AllowedToViewFinancials, ShowPayrollCode, False)
+                        ' A department/pay group pair with no rows adds no section. For example, 3
+                        ' departments by 2 groups gives up to 6 sections.
+                        If stblDeptGroup.Rows.Count > 0 Then
+                            ConvertSubmittedTimesheetData.Sections.Add(stblDeptGroup)
+                        End If
+                    Next grpIndex
+                Next deptIndex
+            Else
+                'Add a section for each Pay group
+                For grpIndex = 0 To useGroup.Groups.Count - 1
+                    stblGroup = BuildTimesheetSection(Form, useGroup, stfUse, StartDate, newSubmit, _
+                                                      FullSiteName & " - " & useGroup.Groups(grpIndex).Name & strPayGroup, useGroup.Groups(grpIndex).Name, _
+                                                      True, FormatForPayroll, ForExport, "", IncludeFinancials, ForBeldalia, AllowedToViewFinancials, ShowOntimesheetEvenIfMarkedNotTo, True, _
+                                                      PutTotalColumnsFirst, ShowPayrollCode, SortByPayrollCode, strNotFoundStaffCodes, False)
+                    If Not override2PagesWide Then stblGroup.TwoPagesWide = True
+                    FormatSubmittedTimesheetPrintSection(newSubmit, stblGroup, FormatForPayroll, IncludeFinancials, AllowedToViewFinancials, ShowPayrollCode, False)
+                    If stblGroup.Rows.Count > 0 Then
+                        ConvertSubmittedTimesheetData.Sections.Add(stblGroup)
+                    End If
+                Next grpIndex
+            End If
+        ElseIf usingDepartments Then
+            For deptIndex = 0 To _comodFiles.GarviDex.Departments.Count - 1
+                stblDept = BuildTimesheetSection(Form, useGroup, stfUse, StartDate, newSubmit, _
+                                                 _comodFiles.GarviDex.Departments(deptIndex).Name & RES_X_Timesheet & strPayGroup, "", _
+                                                 True, FormatForPayroll, ForExport, _comodFiles.GarviDex.Departments(deptIndex).Name, IncludeFinancials, ForBeldalia, AllowedToViewFinancials, ShowOntimesheetEvenIfMarkedNotTo, True, _
+                                                 PutTotalColumnsFirst, ShowPayrollCode, SortByPayrollCode, strNotFoundStaffCodes, ForcePayGroup)
+                If Not override2PagesWide Then stblDept.TwoPagesWide = True
+                FormatSubmittedTimesheetPrintSection(newSubmit, stblDept, FormatForPayroll, IncludeFinancials, AllowedToViewFinancials, ShowPayrollCode, ForcePayGroup)
+                If stblDept.Rows.Count > 0 Then
+                    ConvertSubmittedTimesheetData.Sections.Add(stblDept)
+                End If
+            Next deptIndex
+        Else
+            stblWages = BuildTimesheetSection(Form, useGroup, stfUse, StartDate, newSubmit, _
+                                              FullSiteName & RES_X_Timesheet & strPayGroup, "", _
+                                              True, FormatForPayroll, ForExport, "", IncludeFinancials, ForBeldalia, AllowedToViewFinancials, ShowOntimesheetEvenIfMarkedNotTo, True, _
+                                              PutTotalColumnsFirst, ShowPayrollCode, SortByPayrollCode, strNotFoundStaffCodes, ForcePayGroup)
+            If Not override2PagesWide Then stblWages.TwoPagesWide = True
+            FormatSubmittedTimesheetPrintSection(newSubmit, stblWages, FormatForPayroll, IncludeFinancials, AllowedToViewFinancials, ShowPayrollCode, ForcePayGroup)
+            ' In the single-section path the section is added even when it has no rows.
+            ConvertSubmittedTimesheetData.Sections.Add(stblWages)
+        End If
+
+        ' This runs on the timesheet sections only. The notes, rate-change and termination
+        ' sections are inserted after this call.
+        FinalisePrintData(ConvertSubmittedTimesheetData)
+
+        '-------------------------------------
+        'Notes section
+        stblNotes = BuildEndOfDayNotesSection(StartDate, newSubmit.DayNotes, newSubmit.rawDeptNotes, FullSiteName & " For the Week Ending: " & Format(StartDate, "dd MMMM, yyyy") & " to " & Format(StartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "dd MMMM, yyyy"))
+        ' Notes, rate changes and terminations are forced to one page wide, again only when
+        ' override2PagesWide is not set.
+        If Not override2PagesWide Then stblNotes.TwoPagesWide = False
+
+        ' Sections inserted at index 0 end up in reverse order of insertion. When all of them are
+        ' present, the order is terminations, rate changes, notes, then the timesheet sections.
+        If stblNotes.Rows.Count > 0 AndAlso printNotes Then
+            'add a new section
+            ConvertSubmittedTimesheetData.Sections.Insert(0, stblNotes)
+        End If
+
+        ' Rate changes and terminations are added only when ForBeldalia is set. Rate changes also
+        ' need HideRateChangesOnTS to be off.
+        If ForBeldalia Then
+            'Rate changes section
+            If Not _comodFiles.GarviDex.HideRateChangesOnTS Then
+                stblDeptNotes = BuildChangedRatesSection(stfUse, StartDate, newSubmit.WageRates, FullSiteName & " Rate Changes: " & Format(StartDate, "dd MMMM, yyyy") & " to " & Format(StartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "dd MMMM, yyyy"), AllowedToViewFinancials)
+                If Not override2PagesWide Then stblDeptNotes.TwoPagesWide = False
+
+                If stblDeptNotes.Rows.Count > 0 Then
+                    'add a new section
+                    ConvertSubmittedTimesheetData.Sections.Insert(0, stblDeptNotes)
+                End If
+            End If
+
+            'Terminations section
+            stblTerms = BuildTerminationsSection(stfUse, StartDate, newSubmit.Terminations, FullSiteName & " Terminations: " & Format(StartDate, "dd MMMM, yyyy") & " to " & Format(StartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "dd MMMM, yyyy"))
+            If Not override2PagesWide Then stblTerms.TwoPagesWide = False
+
+            If stblTerms.Rows.Count > 0 Then
+                ConvertSubmittedTimesheetData.Sections.Insert(0, stblTerms)
+            End If
+        End If
+
+    End Function
+
+
+    ''' <summary>
+    ''' Builds a single-section printout of the submitted timesheet using BuildPayLine.
+    ''' </summary>
+    Public Function ConvertSubmittedTimesheetSplitRole(ByVal stfUse As clStaff, ByVal StartDate As Date, ByVal useSubmit As clSubmitted, ByVal SendByPayGroup As Boolean, ByVal FormatForPayroll As Boolean, ByVal ForExport As Boolean, ByVal IncludeFinancials As Boolean, ByVal ForBeldalia As Boolean, ByVal ShowSurnameLast As Boolean, ByVal FullSiteName As String, ByVal AllowedToViewFinancials As Boolean, ByVal ShowOntimesheetEvenIfMarkedNotTo As Boolean, ByVal PutTotalColumnsFirst As Boolean, _
+                                                       Optional printNotes As Boolean = True) As clPrintData
+
+        'For this routine, can assume that every clWeeklyWages row is a timesheet line with hours
+        Dim useGroup As clGroups.clPayGroup = _comodFiles.Groups.GetPayGroupAt(StartDate)
+        ' The caller's rows keep their order. The sort below always passes True where
+        ' ConvertSubmittedTimesheetData passes Not SortTimesheetsbyFirst, and no options are read
+        ' here.
+        Dim newSubmit As clSubmitted = Clone(useSubmit)
+        'make copy so can sort
+        Dim strPayGroup As String
+
+        Dim stblWeekly As clPrintData.SectionDetail
+
+        '-------------------------------------
+        'Sort so that it is sorted in assigned rate order
+        newSubmit.Rows.Sort(stfUse, False, ShowSurnameLast, True, False)
+
+        '-------------------------------------
+        ConvertSubmittedTimesheetSplitRole = New clPrintData
+        '-------------------------------------
+
+        strPayGroup = RES_Timesheet & " " & Format(StartDate, "dd MMMM, yyyy") & " to " & Format(StartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "dd MMMM, yyyy")
+
+
+        ' The whole site goes into one section, with no split by department or pay group and no
+        ' notes, rate changes or terminations.
+        stblWeekly = BuildPayLine(useGroup, stfUse, StartDate, newSubmit, FullSiteName & RES_X_Timesheet & strPayGroup, "", True, FormatForPayroll, ForExport, "", IncludeFinancials, ForBeldalia, AllowedToViewFinancials, ShowOntimesheetEvenIfMarkedNotTo, True, _
+                                  PutTotalColumnsFirst)
+        ConvertSubmittedTimesheetSplitRole.Sections.Add(stblWeekly)
+        FinalisePrintData(ConvertSubmittedTimesheetSplitRole)
+
+
+    End Function
+
+
+    ''' <summary>
+    ''' Adds one row per non-blank day note. In department mode, it adds one row per non-blank
+    ''' department note, prefixed with the department name. When there are no notes, only the
+    ''' heading remains.
+    ''' </summary>
+    Private Function BuildEndOfDayNotesSection(ByVal StartDate As Date, ByVal DayNotes() As String, ByVal DeptNotes As List(Of List(Of clSubmitted.clDeptNotes)), ByVal Title As String) As clPrintData.SectionDetail
+
+        Dim stbl As New clPrintData.SectionDetail(Title, 10, 28, 100, False)
+        Dim rowHeading As New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 14, System.Drawing.FontStyle.Bold, False)
+        Dim rowDetail As clPrintData.RowDetail
+        Dim i As Int32, x As Int32, deptNote As String
+
+        rowHeading.Cells.AddText(RES_DateTotalStaffNote, -1, -1, -1, False, Nothing)
+        rowHeading.Cells.AddText(RES_Notes, -1, -1, -1, False, Nothing)
+
+        stbl.HeadingRows.Add(rowHeading)
+
+        ' The loop always covers 14 days, even for a weekly sheet. Outside department mode,
+        ' DayNotes must therefore hold at least 14 entries. The department path skips any day
+        ' beyond DeptNotes.Count.
+        For i = 0 To 13
+            If _comodFiles.GarviDex.EndOfDayByDepartment Then
+                If DeptNotes Is Nothing Then Continue For
+                If DeptNotes.Count <= i Then Continue For
+                For x = 0 To DeptNotes(i).Count - 1
+                    deptNote = DeptNotes(i)(x).Notes.Trim
+                    If deptNote = "" Then Continue For
+                    rowDetail = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
+                    rowDetail.Cells.AddText(Format(StartDate.AddDays(i), "date dd MMM"), -1, -1, -1, False, Nothing)
+                    rowDetail.Cells.AddText(DeptNotes(i)(x).Department & ": " & deptNote, -1, -1, -1, False, Nothing)
+                    stbl.Rows.Add(rowDetail)
+                    ' The height is set after the row is added. It is measured from the note text
+                    ' alone, without the department prefix, plus 5 of padding.
+                    rowDetail.Height = measureStringHeight(deptNote, -1, Nothing) + 5
+                Next
+            Else
+                If DayNotes(i) Is Nothing OrElse DayNotes(i).Trim = "" Then Continue For
+                rowDetail = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
+                rowDetail.Cells.AddText(Format(StartDate.AddDays(i), "date dd MMM"), -1, -1, -1, False, Nothing)
+                rowDetail.Cells.AddText(DayNotes(i).Trim, -1, -1, -1, False, Nothing)
+                stbl.Rows.Add(rowDetail)
+                rowDetail.Height = measureStringHeight(DayNotes(i).Trim, -1, Nothing) + 5
+            End If
+
+        Next i
+
+        If stbl.Rows.Count > 0 Then
+            stbl.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Bold, -1)
+            stbl.ApplyColumnStyle(1, modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Regular, -1)
+        End If
+
+        Return stbl
+
+    End Function
+
+    ''' <summary>
+    ''' Adds one row per termination, showing the staff name or code and the termination date.
+    ''' </summary>
+    Private Function BuildTerminationsSection(ByVal stfUse As clStaff, ByVal StartDate As Date, ByVal submitTerms As List(Of clSubmitted.clTerm), ByVal FullSiteName As String) As clPrintData.SectionDetail
+
+
+        Dim stblTerms As New clPrintData.SectionDetail(FullSiteName, 10, 28, 100, False)
+        Dim rowHeading As clPrintData.HeadingRowDetail
+        Dim rowDetail As clPrintData.RowDetail
+        Dim i As Int32, staffIndex As Int32
+
+
+        ' With no terminations list, the section has no heading and no rows. The caller checks
+        ' Rows.Count, so nothing is added.
+        If submitTerms Is Nothing Then Return stblTerms
+
+        rowHeading = New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 14, System.Drawing.FontStyle.Bold, False)
+        rowHeading.Cells.AddText(RES_Employee, -1, -1, -1, False, Nothing)
+        rowHeading.Cells.AddText(RES_Surname, -1, -1, -1, False, Nothing)
+        rowHeading.Cells.AddText(RES_FirstName, -1, -1, -1, False, Nothing)
+
+        stblTerms.HeadingRows.Add(rowHeading)
+        For i = 0 To submitTerms.Count - 1
+            rowDetail = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
+            ' When a staff code is not in stfUse, the code is printed with the RES_Code prefix and
+            ' the next cell is left blank.
+            staffIndex = stfUse.IndexOf(submitTerms(i).StaffCode, True)
+            If staffIndex = -1 Then
+                rowDetail.Cells.AddText(RES_Code & submitTerms(i).StaffCode, -1, -1, -1, False, Nothing)
+                rowDetail.Cells.AddText("", -1, -1, -1, False, Nothing)
+            Else
+                rowDetail.Cells.AddText(stfUse(staffIndex).Surname, -1, -1, -1, False, Nothing)
+                rowDetail.Cells.AddText(stfUse(staffIndex).FirstName, -1, -1, -1, False, Nothing)
+            End If
+
+            rowDetail.Cells.AddText(Format(submitTerms(i).TermDate, "dd MMM"), -1, -1, -1, False, Nothing)
+            stblTerms.Rows.Add(rowDetail)
+        Next i
+        ' Column styles are applied only when rows exist.
+        If stblTerms.Rows.Count > 0 Then
+            stblTerms.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Bold, -1)
+            stblTerms.ApplyColumnStyle(1, modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Bold, -1)
+            stblTerms.ApplyColumnStyle(2, modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Regular, -1)
+        End If
+
+        Return stblTerms
+
+    End Function
+
+End Module
+End Namespace

@@ -1,0 +1,472 @@
+Imports System.Threading
+Imports BridaToSSOData
+Imports BridaToTypesLib
+Imports ObsaTo
+Imports SolriNia
+
+Namespace WelroDex
+Partial Public Module modSportal
+
+    Public mNationalPublicHolidays As List(Of Date)
+    Public mSiteChangedSequence As List(Of String)
+    ''' <summary>
+    ''' Write-only setter that appends one tab-separated record (user, tag, time, caller, old site,
+    ''' "changed to", new site) to mSiteChangedSequence. If the list is Nothing the Add throws, the
+    ''' empty Catch swallows it, and the event is simply not recorded.
+    ''' </summary>
+    Public WriteOnly Property SitechangedEvent(SessUName As String,
+                                     PreviousSiteCode As String,
+                                     FromSub As String,
+                                     CancelRes As String) As String
+        Set(ByVal value As String)
+            Try
+                mSiteChangedSequence.Add(SessUName & vbTab &
+                                         "SitechangedEvent" & vbTab &
+                                         Now.ToString & vbTab &
+                                         "by " & FromSub & vbTab &
+                                         PreviousSiteCode & vbTab &
+                                         "changed to" & vbTab &
+                                         value)
+
+            Catch ex As Exception
+
+            End Try
+
+        End Set
+    End Property
+
+    Private Function ComputeSha256Hex(ByVal input As String) As String
+
+        Dim hashvalue As String
+
+        Dim bytesToHash() As Byte
+
+        Dim sha256obj As System.Security.Cryptography.SHA256Managed = New System.Security.Cryptography.SHA256Managed
+
+        ' ASCII encoding turns any non-ASCII character into '?' before hashing, so such inputs can
+        ' hash alike.
+        bytesToHash = System.Text.ASCIIEncoding.ASCII.GetBytes(input)
+
+        Dim theh As Byte() = sha256obj.ComputeHash(bytesToHash)
+
+        hashvalue = ""
+
+        For Each b As Byte In theh
+
+            ' x2 writes each byte as two lowercase hex digits, for example 10 becomes "0a", so the
+            ' 32-byte hash always gives 64 characters.
+            hashvalue += String.Format("{0:x2}", b)
+
+        Next
+
+        Return hashvalue
+
+    End Function
+
+    Public ManageBridaToInUse As Boolean
+    Public OverrideDisableChangesToDataOnServer As Boolean
+
+    Public mWhichServer As String
+
+    Public Function IsNationalPublicHoliday(ForDate As DateTime) As Boolean
+
+        ' Only the date part of ForDate is compared, so a stored holiday matches only if it is
+        ' held at midnight.
+        Return CurrentNationalPublicHolidays.Contains(ForDate.Date)
+
+    End Function
+
+    Public Function GetNationalPublicHolidaysFromSportal() As List(Of Date)
+
+        ' Up to three attempts with a 40 ms pause between them. With no network it returns an
+        ' empty list at once and makes no retry.
+        For I As Integer = 1 To 3
+
+            If Not My.Computer.Network.IsAvailable Then
+
+                Return New List(Of Date)
+
+            End If
+
+            Dim dWithSunMIDs As List(Of Date) = New List(Of Date)
+
+            Dim dWithOutSunMIDs As List(Of Date) = New List(Of Date)
+
+            Dim dwWithOutSunMIDsJSON As String = ""
+
+            Dim sUsername As String = Cloud.Session.modSession.Username
+
+            ' Asks for the current year only, so holidays in the next year are not in this list.
+            Dim strAsUrl As String = "http://api.sportal.example/api/?username=API_USERNAME&key=API_KEY&data={""username"":""" & sUsername & """,""data_request"":""national_public_holidays_" & Now.Year.ToString & "_without_sunmids""}"
+
+            If Global.RemoteRequests.RequestHelper.TrySendRequest(strAsUrl, "NationalPublicHolidaysWithoutSunMIDs.TXT", dwWithOutSunMIDsJSON, "", "") Then
+
+                dWithOutSunMIDs = CType(JSONUtils.JSON_Deserialise(dwWithOutSunMIDsJSON, GetType(List(Of Date))), List(Of Date))
+
+                Return dWithOutSunMIDs
+
+            Else
+
+                If I < 3 Then
+
+                    Thread.Sleep(40)
+
+                Else
+
+                    Return New List(Of Date)
+
+                End If
+
+            End If
+
+        Next
+
+        Return New List(Of Date)
+
+    End Function
+
+    Public ReadOnly Property CurrentNationalPublicHolidays() As List(Of Date)
+        Get
+            ' An empty list counts as not loaded. A failed or empty fetch is therefore tried again
+            ' on every access, and each access can block for all three attempts.
+            If mNationalPublicHolidays Is Nothing OrElse mNationalPublicHolidays.Count = 0 Then
+                mNationalPublicHolidays = GetNationalPublicHolidaysFromSportal()
+            Else
+                Return mNationalPublicHolidays
+            End If
+            Return mNationalPublicHolidays
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Reads this year's and next year's lists from blob keys
+    ''' "NationalPublicHolidaysWithoutSunMIDs&lt;year&gt;". A missing blob is imported from the web
+    ''' and written back, so later calls read the cache.
+    ''' </summary>
+    Public Function xGetNationalPublicHolidaysFromSportal() As List(Of Date)
+
+        If Not My.Computer.Network.IsAvailable Then
+
+            Return New List(Of Date)
+
+        End If
+
+        Dim NPHs As List(Of Date) = New List(Of Date)
+
+        Try
+
+            Dim dWithOutSunMIDsJSON As String = ""
+            Dim dwWithSunMIDsJSON As String = ""
+
+            Dim NPHsKeyPrefix As String = "NationalPublicHolidays"
+
+            Dim NPHsJsonThisY As String = NPHsKeyPrefix & "WithoutSunMIDs" & Now.Year.ToString
+
+            Dim NPHsJsonNextY As String = NPHsKeyPrefix & "WithoutSunMIDs" & Now.AddYears(1).Year.ToString
+
+            Dim NPHsWithoutSunMIDsList As List(Of Date) = Nothing
+
+            Dim NPHsNextYWithoutSunMIDsList As List(Of Date) = Nothing
+
+            Try
+
+                'get the blob data
+                GetSetBlobData(clsSportalAPI_Base.eBlobactions.GetData, NPHsJsonThisY, dWithOutSunMIDsJSON)
+                GetSetBlobData(clsSportalAPI_Base.eBlobactions.GetData, NPHsJsonNextY, dwWithSunMIDsJSON)
+
+
+                If Not dWithOutSunMIDsJSON = "" Then
+
+                    NPHsWithoutSunMIDsList = ObsaTo.Core.JSONDeserialise(Of List(Of Date))(dWithOutSunMIDsJSON)
+
+
+                Else 'go get them from the web and store them
+
+                    Dim NewNPHs As New clsPubHolWebImport(False, Now.Year.ToString)
+
+                    NPHsWithoutSunMIDsList = NewNPHs.NationalPublicHolidays(#1/1/1900#)
+
+                    dWithOutSunMIDsJSON = ObsaTo.Core.JSONSerialise(NPHsWithoutSunMIDsList, New String() {})
+
+                    GetSetBlobData(clsSportalAPI_Base.eBlobactions.SetData, NPHsJsonThisY, dWithOutSunMIDsJSON)
+
+                End If
+
+                If Not dwWithSunMIDsJSON = "" Then
+
+                    NPHsNextYWithoutSunMIDsList = ObsaTo.Core.JSONDeserialise(Of List(Of Date))(dwWithSunMIDsJSON)
+
+                Else
+
+                    Dim NewNPHs As New clsPubHolWebImport(False, Now.AddYears(1).Year.ToString)
+
+                    NPHsNextYWithoutSunMIDsList = NewNPHs.NationalPublicHolidays(#1/1/1900#)
+
+                    dwWithSunMIDsJSON = ObsaTo.Core.JSONSerialise(NPHsNextYWithoutSunMIDsList, New String() {})
+
+                    GetSetBlobData(clsSportalAPI_Base.eBlobactions.SetData, NPHsJsonNextY, dwWithSunMIDsJSON)
+
+                End If
+
+            Catch ex As Exception
+                Dim Message As String = ex.ToString
+                ' SendEmailViaCloud catches its own errors, so a failed report does not stop the
+                ' merge below.
+                SendEmailViaCloud("info@roster.example", "support@roster.example", "Getting National Public Holidays From API", Message)
+            End Try
+
+            ' If the inner block failed, a list can still be Nothing. AddRange then throws into
+            ' the outer Catch, and the result holds only what was added before, possibly nothing.
+            NPHs.AddRange(NPHsWithoutSunMIDsList)
+            NPHs.AddRange(NPHsNextYWithoutSunMIDsList)
+
+        Catch ex As Exception
+
+
+        End Try
+
+        Return NPHs
+
+    End Function
+
+    ''' <summary>
+    ''' Returns False instead of throwing on any failure. Example subject: "Error" sent by user "jo"
+    ''' becomes "Error from jo - (WLR)". Machine, product, version and user lines are placed before
+    ''' the caller's HTML body.
+    ''' </summary>
+    Public Function SendEmailViaCloud(emFrom As String, emTo As String, emSubject As String, emBody As String, Optional Attachments As List(Of String) = Nothing) As Boolean
+
+        Dim Sent As Boolean
+
+        Try
+
+            Dim newEmsubj As String = emSubject & If(emSubject.Trim.EndsWith(Cloud.Session.modSession.Username), "", " from " & Cloud.Session.modSession.Username)
+
+            Dim MsgForWageLinkService As New ObsaTo.Core.EmailMessage(emFrom, emTo, newEmsubj & " - (WLR)", "", "", "", "", False)
+
+            Dim HTMLMessageCode As String = emBody
+
+            emBody = ""
+
+            emBody += "<br>"
+
+            emBody += My.Computer.Name & "<br>"
+
+            emBody += Application.ProductName & "<br>"
+
+            emBody += My.Application.Info.AssemblyName & " v" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build & "." & My.Application.Info.Version.Revision & "<br>"
+
+            emBody += "User.Name: " & My.User.Name & "<br>"
+
+            emBody += "_comodFiles.Access.UserName: " & _comodFiles.Access.UserName & "<br>"
+
+            emBody += "<br>" & HTMLMessageCode
+
+
+            MsgForWageLinkService.HTMLBody = "<DIV>" & emBody & "</DIV>"
+
+            If Attachments IsNot Nothing Then
+
+                'Add attachments to the email
+                Try
+
+                    ' Paths that do not exist are skipped. An exception here stops any further
+                    ' attachments, but the message is still sent.
+                    For idx As Integer = 0 To Attachments.Count - 1
+
+                        If My.Computer.FileSystem.FileExists(Attachments(idx)) Then
+                            Dim NewAttachment As ObsaTo.Core.EmailMessage.Attachment = New ObsaTo.Core.EmailMessage.Attachment(Attachments(idx))
+
+
+                            MsgForWageLinkService.Attachments.Add(NewAttachment)
+
+                        End If
+                    Next
+
+                Catch ex As Exception
+
+                End Try
+
+            End If
+
+            Sent = EmailUtilsv2_0.modAPIEmailsv2_0.Send(_comodMain.BridaToAPIv2_0, Cloud.Session.modSession.Username, MsgForWageLinkService, "", 0)
+
+        Catch ex As Exception
+
+            Sent = False
+
+        End Try
+
+        Return Sent
+
+    End Function
+
+    Public Sub SetWageLinkEmailLastTS()
+
+    End Sub
+
+    Public EndPointBatchList As List(Of String)
+
+    Public Property WhichSportalServer As String
+        Get
+            ' When PortalURL is empty, the getter overwrites any value set earlier with a fixed
+            ' marker.
+            If _comodFiles.GarviDex.PortalURL = "" Then
+                mWhichServer = "vulnerable"
+
+            End If
+
+            Return mWhichServer
+
+        End Get
+        Set(ByVal value As String)
+            mWhichServer = value
+        End Set
+    End Property
+
+    Public SportalSiteRec As SportalSiteInfo
+
+    Public Sub DoNotificationWork(ThisMessage As Object)
+
+    End Sub
+
+    Private _sessionFlag As Boolean
+
+    Private AuditEmailTo As String
+
+    Public Function Get_LeaveActionCodes() As DataTable
+
+        Return WNCActMgr.ReadData("SELECT leave_code,description FROM [" + gReportingListName + $"].leave_codes", "leave_codes")
+
+    End Function
+
+    ''' <summary>
+    ''' check for PubHols and Weekend Days in a specified Date Range
+    ''' </summary>
+    ''' <param name="FromDate"></param>
+    ''' <param name="ToDate"></param>
+    ''' <param name="PubHolmsg"></param>
+    ''' <param name="WeekendMsg"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Function HasWeekend_Or_HasPubHols(ByVal FromDate As String, ByVal ToDate As String, ByRef PubHolmsg As String, ByRef WeekendMsg As String) As Boolean
+
+        HasWeekend_Or_HasPubHols = False
+
+        PubHolmsg = ""
+        WeekendMsg = ""
+
+        ' Only this exact placeholder in FromDate returns early, with both messages empty. Any
+        ' other unparsable text makes CDate throw.
+        If FromDate = "dd/mm/yy" Then Exit Function
+
+        Dim Entries As New List(Of clPubHols.Entry)
+
+        'check for pub hols
+        Dim PubHolPeriodes As clPubHols
+        PubHolPeriodes = _comodMain.Clone(_comodFiles.PubHols)
+        PubHolPeriodes.SortByDate(False)
+
+        Dim FromDt As Date = CDate(FromDate).Date
+        Dim ToDt As Date = CDate(ToDate).Date
+
+        Dim cntr As Integer
+        Dim EndPubHols As Integer
+
+        EndPubHols = PubHolPeriodes.Count - 1
+
+        Dim pb As clPeriod
+
+        Dim PhDate As Date
+        Dim PhStartsAt As Date
+        Dim PhEndsAt As Date
+
+        For cntr = 0 To EndPubHols
+
+            ' Exit For relies on SortByDate(False) putting later dates first. The first holiday
+            ' before FromDt ends the scan.
+            If PubHolPeriodes(cntr).DateValue >= FromDt Then
+
+                If PubHolPeriodes(cntr).DateValue >= CDate(FromDate).Date And PubHolPeriodes(cntr).DateValue <= CDate(ToDate).Date Then 'tags ph as at least within the time period of the leave....
+
+                    ' Holidays with no day parts are never reported.
+                    If PubHolPeriodes(cntr).rawDayParts.Count > 0 Then
+
+                        ' A span of 1440 minutes is a whole day, so the time of day of the leave
+                        ' is not checked.
+                        If PubHolPeriodes(cntr).rawDayParts(0).EndTime.MinutesSinceMidnight - PubHolPeriodes(cntr).rawDayParts(0).StartTime.MinutesSinceMidnight = 1440 Then
+
+                            HasWeekend_Or_HasPubHols = True
+                            Entries.Add(PubHolPeriodes(cntr))
+
+                        Else
+
+                            pb = PubHolPeriodes(cntr).rawDayParts(0)
+
+                            PhDate = PubHolPeriodes(cntr).DateValue
+
+                            ' Example: a part from 540 to 780 minutes gives 09:00–13:00 on the
+                            ' holiday date. This is checked against the full leave times, not only
+                            ' the dates.
+                            PhStartsAt = PhDate.AddMinutes(pb.StartTime.MinutesSinceMidnight)
+                            PhEndsAt = PhDate.AddMinutes(pb.EndTime.MinutesSinceMidnight)
+
+                            If DateRangesOverlap(CDate(FromDate), CDate(ToDate), PhStartsAt, PhEndsAt) Then
+                                HasWeekend_Or_HasPubHols = True
+                                Entries.Add(PubHolPeriodes(cntr))
+                            End If
+
+                        End If
+
+                    End If
+
+                End If
+
+            Else
+
+                Exit For
+
+            End If
+
+        Next
+
+        If HasWeekend_Or_HasPubHols Then
+
+            If Entries.Count > 0 Then
+
+                PubHolmsg += "Public holidays in this period:"
+                PubHolmsg += "  "
+                PubHolmsg += "  "
+
+                For Wkndcntr As Integer = 0 To Entries.Count - 1
+
+                    PubHolmsg += " " & Format(Entries(Wkndcntr).DateValue, "ddd dd MMM yy")
+                    PubHolmsg += "  "
+
+                Next
+
+            End If
+
+        End If
+
+        ' Weekend days are counted even when no holiday was found.
+        Dim WkndCount As Integer = CountWeekends(CDate(FromDate), CDate(ToDate))
+
+        WeekendMsg = ""
+
+        If WkndCount > 1 Then
+            WeekendMsg += "This period includes " & WkndCount.ToString & " weekend days"
+        ElseIf WkndCount = 1 Then
+            WeekendMsg += "This period includes a weekend day"
+        End If
+
+        ' The result is worked out again from the messages, so weekend days alone also return
+        ' True.
+        Return PubHolmsg <> "" OrElse WeekendMsg <> ""
+
+    End Function
+
+    Private _dataUtils As Utils
+
+End Module
+End Namespace

@@ -1,0 +1,84 @@
+Namespace WelroDex
+Partial Public Class ucSurveyQuestionEntry
+  Inherits UserControl
+
+  ''' <summary>
+  ''' When a capture is in progress, each standard control is swapped for its styled copy and the
+  ''' standard panel is hidden. Otherwise the styled panel is hidden instead.
+  ''' </summary>
+  Public Sub TransferControls()
+    If AppSettings.ControlHelpers.CaptureInProgress Then
+      Me.Size = nlPnlQuestion.Size
+
+      AppSettings.ControlHelpers.ReplaceControl(lblQno, nlLblQno)
+      AppSettings.ControlHelpers.ReplaceControl(txtQuestionText, nltxtQuestion)
+      AppSettings.ControlHelpers.ReplaceControl(pnlQtype, nlpnlQtype)
+      AppSettings.ControlHelpers.ReplaceControl(rdFreeText, nlRDFreeText)
+      AppSettings.ControlHelpers.ReplaceControl(rdMultipleOptions, nlrdMultipleOptions)
+      AppSettings.ControlHelpers.ReplaceControl(chkMultipleSelection, nlChkMultipleSelection)
+      AppSettings.ControlHelpers.ReplaceControl(pnlmchoice, nlPnlMChoice)
+      AppSettings.ControlHelpers.ReplaceControl(txtOption, nltxtOption)
+      AppSettings.ControlHelpers.ReplaceControl(btnAddOption, nlbtnAddOption)
+      AppSettings.ControlHelpers.ReplaceControl(chkMultiLine, nlchkMultiLine)
+      AppSettings.ControlHelpers.ReplaceControl(lblSubQuestionFor, nllblSubQuestionFor)
+      AppSettings.ControlHelpers.ReplaceControl(rdReadonlyMessage, nlrdReadOnlyMessage)
+
+      ' The list view has no styled replacement, so it is moved into the styled options panel at a
+      ' fixed size and position and takes the styled label's font to match its neighbours.
+      With lvOptions
+        .Parent = nlPnlMChoice
+        .Size = New Size(368, 144)
+        .Location = New Point(7, 62)
+        .BringToFront()
+        .Font = nlLblQno.Font
+      End With
+
+      AppSettings.ControlHelpers.ReplaceControl(btnAddSubquestionForOption, nlbtnSubQuestionForOption)
+      AppSettings.ControlHelpers.ReplaceControl(btnRemoveOption, nlbtnRemoveOption)
+      AppSettings.ControlHelpers.ReplaceControl(btnDeleteThisQuestion, nlbtnDeletethisquestion)
+
+      pnlQuestion.Visible = False
+      nlPnlQ.Dock = DockStyle.Fill
+    Else
+      Me.Size = pnlQuestion.Size
+      nlPnlQuestion.Visible = False
+      pnlQ.Dock = DockStyle.Fill
+      Me.Size = pnlQuestion.Size
+    End If
+  End Sub
+
+  Private Sub HandleLoadControls(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    LoadControls()
+  End Sub
+
+  Public Sub ClearControls()
+    txtQuestionText.Text = ""
+
+    rdFreeText.Checked = False
+    rdMultipleOptions.Checked = False
+    lvOptions.Items.Clear()
+    pnlmchoice.Enabled = False
+    chkMultiLine.Checked = False
+    SetAddRemoveText("ADD SUBQUESTION")
+
+    ' ThisQuestion must be set before this call, or reading Qno throws NullReferenceException.
+    lblQno.Text = "Question " & ThisQuestion.Qno
+
+  End Sub
+
+  ''' <summary>
+  ''' Any value other than "ADD SUBQUESTION" switches to the remove caption. The match is
+  ''' case-sensitive, and the rest of the caption text is kept.
+  ''' </summary>
+  Sub SetAddRemoveText(ByVal txt As String)
+    If txt = "ADD SUBQUESTION" Then
+      btnAddSubquestionForOption.Text = btnAddSubquestionForOption.Text.Replace("REMOVE SUBQUESTION", "ADD SUBQUESTION")
+      Exit Sub
+    End If
+
+    btnAddSubquestionForOption.Text = Replace(btnAddSubquestionForOption.Text, "ADD SUBQUESTION", "REMOVE SUBQUESTION")
+
+  End Sub
+
+End Class
+End Namespace

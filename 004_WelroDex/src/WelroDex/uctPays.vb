@@ -1,0 +1,127 @@
+Imports System.Math
+Imports SolriNia.Core
+Imports SolriNia
+Imports ObsaTo
+Imports ObsaTo.Core
+
+Namespace WelroDex
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Friend Class uctPays
+    Inherits System.Windows.Forms.UserControl
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' This list starts out empty rather than Nothing, so callers can add to it straight away.
+    ''' </summary>
+    Public AllDepartments As List(Of String) = New List(Of String)
+    Public Event DateSelected As DateSelectedHandler
+    Public Event TabSelected As TabSelectedHandler
+
+    ''' <summary>
+    ''' This filter list also starts empty rather than Nothing.
+    ''' </summary>
+    Public msDepartmentFilter As List(Of String) = New List(Of String)
+
+    Private mpayUse As clGroups.clPayGroup
+
+    Private Const TOTALS_OFFSET As Integer = -10
+
+    Private Const SHIFT_SELECTOR_WIDTH_OFFSET As Integer = 220
+
+    ''' <summary>
+    ''' These are instance fields rather than constants, so the shift selector count can differ
+    ''' between instances and change at run time.
+    ''' </summary>
+    Private MAX_SHIFT_SELECTOR_COUNT As Integer = 15
+    Private SHIFT_SELECTOR_COUNT As Integer = 15
+    Private SHIFT_SELECTOR_WIDTH As Integer
+    ''' <summary>
+    ''' These sizes depend on AppSettings.ControlHelpers.CaptureInProgress and are read once, when
+    ''' the control is constructed. Changing that setting later does not alter an instance that
+    ''' already exists.
+    ''' </summary>
+    Private FIRST_SHIFT_SELECTOR_TOP As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, 54, 42)
+    ''' <summary>
+    ''' NEW_LOOK_LARGE_SHIFT_SELECTOR_HEIGHT is a Const, so it can be used here even though it is
+    ''' declared further down.
+    ''' </summary>
+    Private SHIFT_SELECTOR_HEIGHT As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, NEW_LOOK_LARGE_SHIFT_SELECTOR_HEIGHT, 22)
+    Private SHIFT_SELECTOR_PADDING As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, -1, 14)
+
+    Private Const SHIFT_SELECTORS_LEFT As Integer = 146
+    Private STAFF_STRIP_HEIGHT As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, 20, 16)
+    Private TIME_STRIP_HEIGHT As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, 22, 12)
+    Private TIME_STRIP_OVERHANG As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, 0, 20)
+    Private STAFF_LABEL_LEFT As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, 0, 6)
+    Private STAFF_LABEL_PADDING As Integer = If(AppSettings.ControlHelpers.CaptureInProgress, 0, 6)
+    Private Const ROSTER_STRIP_HEIGHT As Integer = 12
+    ''' <summary>
+    ''' The roster text and fill colours are fixed when the control is constructed. A theme change
+    ''' after that does not recolour this instance.
+    ''' </summary>
+    Private ROSTER_TEXT_COLOUR As Color = If(_comodMain.UseRebrandDarkMode(), BlackColour(), WhiteColour())
+    Private ROSTER_FILL_COLOUR As Color = If(AppSettings.ControlHelpers.CaptureInProgress, If(IsRebrandDarkModeEnabled(), ColorFromRgb(180, 180, 180), ColorFromRgb(31, 46, 55)), BlackColour())
+    Private Const NEW_LOOK_LARGE_SHIFT_SELECTOR_HEIGHT As Integer = 40
+    Private Const NEW_LOOK_SMALL_SHIFT_SELECTOR_HEIGHT As Integer = 26
+
+    Private mbIgnoreScroll As Boolean = False
+
+    Private mlblStaff() As Label
+    Private mroRoster() As RosterStrip
+    Private mroShift() As RosterStrip
+    Private lblDate() As Label
+    Private mlblShiftHours() As Label
+    Private mtiTimes As TimeStrip
+    Private mssStaff As StaffStrip
+    Private miTopVisibleLine As Integer
+    'objects to hold the roster and filtered rosters
+    Protected mPays As clPays = New clPays
+    Private mFiltered As clPays = New clPays
+    Private mbRosterByEmployee As Boolean = False
+    Private miLastSelectedTabIndex As Integer = 0
+    Private mSubmitted As clSubmitted
+
+    Private mbIniting As Boolean = True
+    Private mbInitialised As Boolean = False
+    Private mbPayUseInited As Boolean = False
+    Private mbIndicateOT As Boolean = False
+
+    Private _totalHoursLabel As System.Windows.Forms.Label = New System.Windows.Forms.Label
+
+    Private pnlStaffCount As System.Windows.Forms.Panel = New System.Windows.Forms.Panel
+
+    Private SplitterMaximized As Boolean = False
+
+
+    Private lblNewLookStaffBorder As System.Windows.Forms.Label = New System.Windows.Forms.Label
+    Private lblNewLookTime As System.Windows.Forms.Label = New System.Windows.Forms.Label
+
+    Protected mbCostsShowing As Boolean = False
+
+    Private mRoster As clRoster
+    Private mRosterAPIv1_0 As SolriNia.Core.Roster
+    Private mRosterAPIv2_0 As ObsaTo.Core.Roster
+    Private mTSStaff As clStaff
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Components are disposed only on an explicit Dispose call. On the finalizer path,
+        ' disposing is False and they are left alone.
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        ' The base class is always disposed, whichever path led here.
+        MyBase.Dispose(disposing)
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace WelroDex
+Partial Class uctRosterAPIv2_0
+    Inherits System.Windows.Forms.UserControl
+
+End Class
+End Namespace
