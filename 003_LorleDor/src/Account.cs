@@ -2,7 +2,7 @@ using System;
 using System.ComponentModel;
 using System.Drawing.Design;
 using LorleDor.Gateway;
-using LorleDor.Messaging;
+using static LorleDor.Messaging;
 using System.Xml.Serialization;
 using Microsoft.Win32;
 using System.IO;

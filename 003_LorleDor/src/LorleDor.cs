@@ -326,7 +326,7 @@ namespace LorleDor.Diagnostics
         public override void WriteException(Exception ex)
         {
             // Exceptions are reported only when Verbosity is at least Errors.
-            if (Verbosity < LogEntryType.Errors) return;
+            if (Verbosity < LogEntryType.Error) return;
             RaiseWriteLog(ex.ToString());
         }
 

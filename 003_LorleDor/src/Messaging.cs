@@ -863,6 +863,7 @@ namespace LorleDor
                 if (retVal.Success) MessageController.RaiseMessagingStatusChanged("Replies Confirmed OK");
                 else if (retVal.Exception != null) MessageController.RaiseErrorThrown(retVal.Exception);
                 else MessageController.RaiseMessagingStatusChanged(retVal.ReturnText);
+                MessageController.RaiseRepliesConfirmed(retVal.Success);
             }
         }
 

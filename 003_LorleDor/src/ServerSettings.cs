@@ -11,7 +11,7 @@ using System.Xml.Serialization;
 using System.IO;
 using LorleDor.UI.Editors;
 using LorleDor.Diagnostics;
-using LorleDor.Messaging;
+using static LorleDor.Messaging;
 
 namespace LorleDor
 {
@@ -40,6 +40,7 @@ namespace LorleDor
         private ProxyDetails _proxy = new ProxyDetails();
         private bool _testMode = false;
         private Logger _logger = new NoLogger();
+        private string _gatewayAddress = "";
  
 
  
@@ -84,6 +85,7 @@ namespace LorleDor
             _clone._minWaitTime = _minWaitTime;
             _clone._proxy = Proxy.Clone();
             _clone._testMode = _testMode;
+            _clone._gatewayAddress = _gatewayAddress;
             // The logger instance is shared with the clone, not copied.
             _clone._logger = Logger;
             _clone.SetupServers();
@@ -286,6 +288,19 @@ namespace LorleDor
             }
         }
 
+        /// <summary>
+        /// host:port of one gateway to use in place of the fixed hosts, e.g. "127.0.0.1:5080" for
+        /// the stand-in gateway; empty uses the fixed hosts.
+        /// </summary>
+        [DefaultValue("")]
+        [Description("Address (host:port) of a gateway to use in place of the lorledor servers; leave empty for the lorledor servers")]
+        [Category("Default Server Settings")]
+        public string GatewayAddress
+        {
+            get { return _gatewayAddress; }
+            set { _gatewayAddress = value ?? ""; SetupServers(); }
+        }
+
         internal Servers Servers
         {
             get { return _servers;}
@@ -308,6 +323,11 @@ namespace LorleDor
             // Rebuilds the list from the current timeout, secure and test flags. This replaces any
             // server set up earlier, including the test server.
             _servers.Clear();
+            if (_gatewayAddress.Length > 0)
+            {
+                _servers.Add(new Server(_gatewayAddress, _timeOut, _secureServer, _testMode));
+                return;
+            }
             _servers.Add(new Server("primary.smsgateway.example", _timeOut, _secureServer, _testMode));
             _servers.Add(new Server("backup1.smsgateway.example", _timeOut, _secureServer, _testMode, true));
             _servers.Add(new Server("backup2.smsgateway.example", _timeOut, _secureServer, _testMode, true));
@@ -498,6 +518,7 @@ namespace LorleDor
                     LastMessageID = _set.LastMessageID;
                     SecureServer = _set.SecureServer;
                     ValidityPeriod = _set.ValidityPeriod;
+                    _gatewayAddress = _set.GatewayAddress;
 
                     // The saved logger is used only when no real logger is already set.
                     if (this.Logger is NoLogger) _logger = Logger.CreateLogger(_set.Logger.Type, _set.Logger.Settings);

@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using LorleDor.Messaging;
+using static LorleDor.Messaging;
 
 namespace LorleDor.Common
 {

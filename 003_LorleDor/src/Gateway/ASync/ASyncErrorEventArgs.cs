@@ -2,11 +2,13 @@ using System;
 
 namespace LorleDor.Gateway.ASync
 {
+#if false // repeats ASyncErrorEventHandler in ASyncErrorEventArgs.2.cs (the (sender, e) form Messaging.cs uses)
         /// <summary>
     /// Delegate for System that will handle Error event
     /// </summary>
     /// <param name="e"></param>
     internal delegate void ASyncErrorEventHandler(ASyncErrorEventArgs e);
+#endif
 
     /// <summary>
     /// Event associated with Errors

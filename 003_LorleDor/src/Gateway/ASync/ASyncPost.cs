@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.Remoting.Messaging;
 using LorleDor.Gateway.v2;
-using LorleDor.Messaging;
+using static LorleDor.Messaging;
 using Action = LorleDor.Gateway.v2.Action;
 
 namespace LorleDor.Gateway.ASync

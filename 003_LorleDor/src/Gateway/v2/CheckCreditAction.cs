@@ -12,7 +12,7 @@ namespace LorleDor.Gateway.v2
     {
         //Custom Action to return the number of credits available to the account
 
-        public override LorleDor.Gateway.v2.ActionTypes ActionType
+        public override ActionTypes ActionType
         {
             get { return ActionTypes.CheckCredit; }
         }

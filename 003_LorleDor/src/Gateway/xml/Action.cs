@@ -21,7 +21,7 @@ namespace LorleDor.Gateway.xml
         internal abstract string GetPost(Account account);
 
         [XmlIgnore()]
-        public abstract LorleDor.Gateway.xml.ActionTypes ActionType { get; }
+        public abstract ActionTypes ActionType { get; }
 
         [XmlAttribute("Command")]
         public abstract string CommandName { get; set; }
