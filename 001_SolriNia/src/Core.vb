@@ -2005,6 +2005,13 @@ Partial Public Class Core
         Default Property Item(index As Integer) As Object
     End Interface
 
+    ' Markers only: the diff and the serialiser test for the ID list types with TypeOf.
+    <System.Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)> Public Interface IAPIIDList
+    End Interface
+
+    <System.Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)> Public Interface IAPIIDGroupList
+    End Interface
+
     <Serializable, System.Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)> Public Class APIList(Of T)
         Implements IAPIList
 

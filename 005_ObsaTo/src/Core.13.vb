@@ -469,19 +469,19 @@ Partial Public Class Core
     End Function
 
     Public Function GetRosterShiftsOnly(Client As String, ByVal StartDate As Date, ByVal EndDate As Date, ByRef outResult As RosterShiftsList, ByRef outError As String) As Boolean
-        Return SendAPIQuery(Of RosterShiftsList)(RequestType.GET, "", Client, "Rosters", outResult, New Query({"ShiftsOnly", True, "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")}), outError)
+        Return SendAPIQuery(Of RosterShiftsList)(RequestType.GET, "", Client, "Rosters", outResult, New Query({"ShiftsOnly", True.ToString, "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")}), outError)
     End Function
 
     Public Function GetRosterShiftsOnlyFor2Dates(Client As String, ByVal Date1 As Date, ByVal Date2 As Date, ByRef outResult As RosterShiftsList, ByRef outError As String) As Boolean
         ' The two dates go as StartDate and EndDate, together with the TwoDatesOnly flag.
-        Return SendAPIQuery(Of RosterShiftsList)(RequestType.GET, "", Client, "Rosters", outResult, New Query({"ShiftsOnly", True, "TwoDatesOnly", True, "StartDate", Format(Date1, "yyyy-MM-dd"), "EndDate", Format(Date2, "yyyy-MM-dd")}), outError)
+        Return SendAPIQuery(Of RosterShiftsList)(RequestType.GET, "", Client, "Rosters", outResult, New Query({"ShiftsOnly", True.ToString, "TwoDatesOnly", True.ToString, "StartDate", Format(Date1, "yyyy-MM-dd"), "EndDate", Format(Date2, "yyyy-MM-dd")}), outError)
     End Function
 
     Public Function GetRosterAndTimesheetShiftsOnly(Client As String, StartDate As Date, EndDate As Date, ByRef outRosterShifts As RosterShiftsList, ByRef outTimesheetShifts As TimesheetShiftsList, ByRef outError As String) As Boolean
         Dim ShiftsWithExtras As New RosterShiftsWithExtras
         ' Asks for timesheet shifts in the same reply. On failure, both out parameters are left
         ' unchanged.
-        If SendAPIQuery(Of RosterShiftsWithExtras)(RequestType.GET, "", Client, "Rosters", ShiftsWithExtras, New Query({"ShiftsOnly", True, "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "TimesheetAlso", True}), outError) Then
+        If SendAPIQuery(Of RosterShiftsWithExtras)(RequestType.GET, "", Client, "Rosters", ShiftsWithExtras, New Query({"ShiftsOnly", True.ToString, "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "TimesheetAlso", True.ToString}), outError) Then
             outRosterShifts = ShiftsWithExtras.RosterShifts
             outTimesheetShifts = ShiftsWithExtras.TimesheetShifts
             Return True
@@ -494,7 +494,7 @@ Partial Public Class Core
         Dim ShiftsWithExtras As New RosterShiftsWithExtras
         ' Same as the range version, but with the TwoDatesOnly flag. On failure, both out
         ' parameters are left unchanged.
-        If SendAPIQuery(Of RosterShiftsWithExtras)(RequestType.GET, "", Client, "Rosters", ShiftsWithExtras, New Query({"ShiftsOnly", True, "TwoDatesOnly", True, "StartDate", Format(Date1, "yyyy-MM-dd"), "EndDate", Format(Date2, "yyyy-MM-dd"), "TimesheetAlso", True}), outError) Then
+        If SendAPIQuery(Of RosterShiftsWithExtras)(RequestType.GET, "", Client, "Rosters", ShiftsWithExtras, New Query({"ShiftsOnly", True.ToString, "TwoDatesOnly", True.ToString, "StartDate", Format(Date1, "yyyy-MM-dd"), "EndDate", Format(Date2, "yyyy-MM-dd"), "TimesheetAlso", True.ToString}), outError) Then
             outRosterShifts = ShiftsWithExtras.RosterShifts
             outTimesheetShifts = ShiftsWithExtras.TimesheetShifts
             Return True

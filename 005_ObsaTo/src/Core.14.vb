@@ -15,7 +15,7 @@ Partial Public Class Core
     Public Function GetRostersAndTimesheets(Client As String, StartDate As Date, EndDate As Date, ByRef outOrigRoster As Roster, ByRef outRosterToChange As Roster, ByRef outTimesheet As Timesheet, ByRef outError As String) As Boolean
         Dim lResult As New RosterWithExtras
         If FASTER Then
-            If SendAPIQueryFaster(0, , Client, "Rosters", lResult,
+            If SendAPIQueryFaster(0, "", Client, "Rosters", lResult,
             New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "TimesheetAlso", True),
             outError) Then
 
@@ -39,7 +39,7 @@ Partial Public Class Core
                 Return False
             End If
         Else
-            If SendAPIQuery(0, , Client, "Rosters", lResult,
+            If SendAPIQuery(0, "", Client, "Rosters", lResult,
             New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "TimesheetAlso", True),
             outError) Then
 
@@ -64,7 +64,7 @@ Partial Public Class Core
     Public Function GetRostersAndStaff(Client As String, StartDate As Date, EndDate As Date, ByRef outOrigRoster As Roster, ByRef outRosterToChange As Roster, ByRef outStaff As StaffList, ByRef outError As String) As Boolean
         Dim lResult As New RosterWithExtras
         If FASTER Then
-            If SendAPIQueryFaster(0, , Client, "Rosters", lResult,
+            If SendAPIQueryFaster(0, "", Client, "Rosters", lResult,
             New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffAlso", True),
             outError) Then
 
@@ -81,7 +81,7 @@ Partial Public Class Core
                 Return False
             End If
         Else
-            If SendAPIQuery(0, , Client, "Rosters", lResult,
+            If SendAPIQuery(0, "", Client, "Rosters", lResult,
             New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffAlso", True),
             outError) Then
 
@@ -102,7 +102,7 @@ Partial Public Class Core
     Public Function GetRostersAndStaffAndSubmittedFlags(Client As String, StartDate As Date, EndDate As Date, ByRef outOrigRoster As Roster, ByRef outRosterToChange As Roster, ByRef outStaff As StaffList, ByRef outSubmittedFlags As List(Of Boolean), ByRef outError As String) As Boolean
         Dim lResult As New RosterWithExtras
         If FASTER Then
-            If SendAPIQueryFaster(0, , Client, "Rosters", lResult,
+            If SendAPIQueryFaster(0, "", Client, "Rosters", lResult,
             New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffAlso", True, "SubmittedFlagsAlso", True),
             outError) Then
 
@@ -119,7 +119,7 @@ Partial Public Class Core
                 Return False
             End If
         Else
-            If SendAPIQuery(0, , Client, "Rosters", lResult,
+            If SendAPIQuery(0, "", Client, "Rosters", lResult,
             New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffAlso", True, "SubmittedFlagsAlso", True),
             outError) Then
 
@@ -140,22 +140,22 @@ Partial Public Class Core
 
 
     Public Function GetRosters(Client As String, ByRef outResult As RosterList, ByRef outError As String) As Boolean
-        Return SendAPIQuery(0, , Client, "Rosters", outResult, New Query(), outError)
+        Return SendAPIQuery(0, "", Client, "Rosters", outResult, New Query(), outError)
     End Function
 
     Public Function GetPublishedRosters(Client As String, ByRef outResult As RosterList, ByRef outError As String) As Boolean
-        Return SendAPIQuery(0, , Client, "Rosters", outResult, New Query("Published", "true"), outError)
+        Return SendAPIQuery(0, "", Client, "Rosters", outResult, New Query("Published", "true"), outError)
     End Function
 
     Public Function GetRosters(Client As String, FromStartDate As Date, ToStartDate As Date, ByRef outResult As RosterList, ByRef outError As String) As Boolean
-        Return SendAPIQuery(0, , Client, "Rosters", outResult, New Query("FromDate", Format(FromStartDate, "yyyy-MM-dd"), "ToDate", Format(ToStartDate, "yyyy-MM-dd")), outError)
+        Return SendAPIQuery(0, "", Client, "Rosters", outResult, New Query("FromDate", Format(FromStartDate, "yyyy-MM-dd"), "ToDate", Format(ToStartDate, "yyyy-MM-dd")), outError)
     End Function
 
     Public Function GetRosters(Client As String, StartDate As Date, EndDate As Date, ByRef outOrigRoster As Roster, ByRef outRosterToChange As Roster, ByRef outError As String) As Boolean
         If FASTER Then
             ' This overload fills both copies from the reply, so each needs its own day filling
             ' and date setting.
-            If SendAPIQuery(0, , Client, "Rosters", outOrigRoster, outRosterToChange, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
+            If SendAPIQuery(0, "", Client, "Rosters", outOrigRoster, outRosterToChange, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
                 CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outOrigRoster)
                 CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outRosterToChange)
                 GetType(Roster).GetField("mtStartDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outOrigRoster, StartDate)
@@ -168,7 +168,7 @@ Partial Public Class Core
                 Return False
             End If
         Else
-            If SendAPIQuery(0, , Client, "Rosters", outOrigRoster, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
+            If SendAPIQuery(0, "", Client, "Rosters", outOrigRoster, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
 
                 CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outOrigRoster)
                 GetType(Roster).GetField("mtStartDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outOrigRoster, StartDate)
@@ -183,7 +183,7 @@ Partial Public Class Core
     End Function
 
     Public Function GetPublishedRosters(Client As String, StartDate As Date, EndDate As Date, ByRef outResult As Roster, ByRef outError As String) As Boolean
-        If SendAPIQuery(0, , Client, "Rosters", outResult, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "Published", "true"), outError) Then
+        If SendAPIQuery(0, "", Client, "Rosters", outResult, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "Published", "true"), outError) Then
             CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outResult)
             GetType(Roster).GetField("mtStartDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outResult, StartDate)
             GetType(Roster).GetField("mtEndDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outResult, EndDate)
@@ -194,7 +194,7 @@ Partial Public Class Core
     End Function
 
     Public Function GetPublishedRosters(Client As String, StartDate As Date, EndDate As Date, StaffCode As String, ByRef outResult As Roster, ByRef outError As String) As Boolean
-        If SendAPIQuery(0, , Client, "Rosters", outResult, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffCode", StaffCode, "Published", "true"), outError) Then
+        If SendAPIQuery(0, "", Client, "Rosters", outResult, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffCode", StaffCode, "Published", "true"), outError) Then
             CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outResult)
             GetType(Roster).GetField("mtStartDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outResult, StartDate)
             GetType(Roster).GetField("mtEndDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outResult, EndDate)
@@ -227,7 +227,7 @@ Partial Public Class Core
 
     Public Function GetRostersPreSubmit(Client As String, StartDate As Date, EndDate As Date, ByRef outOrigRoster As Roster, ByRef outRosterToChange As Roster, ByRef outError As String) As Boolean
         If FASTER Then
-            If SendAPIQuery(0, , Client, "Rosters", outOrigRoster, outRosterToChange, New Query("PreSubmit", "True", "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
+            If SendAPIQuery(0, "", Client, "Rosters", outOrigRoster, outRosterToChange, New Query("PreSubmit", "True", "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
                 CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outOrigRoster)
                 CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outRosterToChange)
                 GetType(Roster).GetField("mtStartDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outOrigRoster, StartDate)
@@ -240,7 +240,7 @@ Partial Public Class Core
                 Return False
             End If
         Else
-            If SendAPIQuery(0, , Client, "Rosters", outOrigRoster, New Query("PreSubmit", "True", "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
+            If SendAPIQuery(0, "", Client, "Rosters", outOrigRoster, New Query("PreSubmit", "True", "StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd")), outError) Then
 
                 CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outOrigRoster)
                 GetType(Roster).GetField("mtStartDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outOrigRoster, StartDate)
@@ -280,7 +280,7 @@ Partial Public Class Core
     End Sub
 
     Public Function GetRosters(Client As String, StartDate As Date, EndDate As Date, StaffCode As String, ByRef outResult As Roster, ByRef outError As String) As Boolean
-        If SendAPIQuery(0, , Client, "Rosters", outResult, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffCode", StaffCode), outError) Then
+        If SendAPIQuery(0, "", Client, "Rosters", outResult, New Query("StartDate", Format(StartDate, "yyyy-MM-dd"), "EndDate", Format(EndDate, "yyyy-MM-dd"), "StaffCode", StaffCode), outError) Then
             CreateMissingDaysAndNullDepartmentInfo(StartDate, EndDate, outResult)
             GetType(Roster).GetField("mtStartDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outResult, StartDate)
             GetType(Roster).GetField("mtEndDate", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(outResult, EndDate)

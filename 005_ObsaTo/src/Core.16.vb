@@ -3,7 +3,10 @@ Imports Newtonsoft.Json
 Partial Public Class Core
 
     ' UPLOAD ****************************************************************************************************
+    ' Repeats CHUNK_SIZE_BYTES in Core.vb (lines 9-17).
+#If False Then
     Private Const CHUNK_SIZE_BYTES As Integer = (1024 * 1024)
+#End If
 
 
 #Region "Documents - upload **********************************************************************************"

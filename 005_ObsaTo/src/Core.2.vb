@@ -37,9 +37,9 @@ Partial Public Class Core
         Dim bResult As Boolean
 
         If FASTER = True Then
-            bResult = SendAPIQuery(Of Access)(RequestType.Read, , Client, "Access", outOrigAccess, outAccessToChange, , outError)
+            bResult = SendAPIQuery(Of Access)(RequestType.GET, "", Client, "Access", outOrigAccess, outAccessToChange, New Query(), outError)
         Else
-            bResult = SendAPIQuery(Of Access)(RequestType.Read, , Client, "Access", outOrigAccess, , outError)
+            bResult = SendAPIQuery(Of Access)(RequestType.GET, "", Client, "Access", outOrigAccess, New Query(), outError)
             If bResult = True Then
                 ' The update methods diff the original against the edited copy. If both names held
                 ' the same object, every edit would show in both and the diff would always be
@@ -97,7 +97,7 @@ Partial Public Class Core
             ' ReadItem is not used and the local copies are left alone.
             q.Parameters.Add(New QueryParameter("Refresh", "True"))
         End If
-        Dim bResult As Boolean = SendAPIQuery(Of Result(Of Access))(Core.RequestType.Update, AuditDescription,
+        Dim bResult As Boolean = SendAPIQuery(Of Result(Of Access))(Core.RequestType.POST, AuditDescription,
                     Client, "Access", result, q, outError)
 
         ' Warnings are copied whenever a request was sent, even if bResult is False.
@@ -160,7 +160,7 @@ Partial Public Class Core
         If RefreshLocalCopy.DoRefresh = True Then
             q.Parameters.Add(New QueryParameter("Refresh", "True"))
         End If
-        Dim bResult As Boolean = SendAPIQuery(Of Result(Of Access))(Core.RequestType.Update, AuditDescription,
+        Dim bResult As Boolean = SendAPIQuery(Of Result(Of Access))(Core.RequestType.POST, AuditDescription,
                     Client, "Access", result, q, outError)
 
         ' The refresh here depends on DoRefresh and ReadItemFailed only; bResult is not checked
@@ -202,7 +202,7 @@ Partial Public Class Core
 
         ' One request asks for balances plus staff, settings and the end date of the last
         ' processed timesheet. This avoids four round trips.
-        bResult = SendAPIQuery(Of SiteAccrualBalancesWithExtras)(Core.RequestType.Read, , Client, "Accruals", Result, New Query("Balances", True,
+        bResult = SendAPIQuery(Of SiteAccrualBalancesWithExtras)(Core.RequestType.GET, "", Client, "Accruals", Result, New Query("Balances", True,
                             "StaffAlso", True, "GarviDexAlso", True, "EndDateOfLastTSAlso", True), outError)
 
         If bResult = True Then
@@ -228,7 +228,7 @@ Partial Public Class Core
         Dim Result As New SiteAccrualBalancesWithExtras()
         Dim bResult As Boolean
 
-        bResult = SendAPIQuery(Of SiteAccrualBalancesWithExtras)(Core.RequestType.Read, , Client, "Accruals", Result, New Query("Balances", True,
+        bResult = SendAPIQuery(Of SiteAccrualBalancesWithExtras)(Core.RequestType.GET, "", Client, "Accruals", Result, New Query("Balances", True,
                             "EndDateOfLastTSAlso", True), outError)
 
         If bResult = True Then
@@ -262,7 +262,7 @@ Partial Public Class Core
         ' apply at the end of that day.
         Dim q As New Query("SetBalances", jsonDiff, "AtEndOfDay", Format(EffectiveAtEndOfDay, "yyyy-MM-dd"))
 
-        Dim bResult As Boolean = SendAPIQuery(Of Result(Of SiteAccrualBalances))(Core.RequestType.Update, AuditDescription,
+        Dim bResult As Boolean = SendAPIQuery(Of Result(Of SiteAccrualBalances))(Core.RequestType.POST, AuditDescription,
                     Client, "Accruals", result, q, outError)
 
         outWarnings = New List(Of String)
@@ -281,7 +281,7 @@ Partial Public Class Core
 
         ' The display read asks AcrossAllSites = True, while the editable read asks False. Their
         ' results are not interchangeable.
-        Return SendAPIQuery(Of AccrualsListItem)(Core.RequestType.Read, , Client, "Accruals", outAccrualsForDisplay, New Query("StaffId", StaffId, "AcrossAllSites", True), outError)
+        Return SendAPIQuery(Of AccrualsListItem)(Core.RequestType.GET, "", Client, "Accruals", outAccrualsForDisplay, New Query("StaffId", StaffId, "AcrossAllSites", True), outError)
 
     End Function
 
@@ -297,7 +297,7 @@ Partial Public Class Core
 
         If FASTER = True Then
             ' Both copies are filled in a single call; no JSON round trip is needed.
-            bResult = SendAPIQuery(Of AccrualsListItem)(Core.RequestType.Read, , Client, "Accruals", outOrigAccruals, outAccrualsToChange, New Query("StaffId", StaffId, "AcrossAllSites", False), outError)
+            bResult = SendAPIQuery(Of AccrualsListItem)(Core.RequestType.GET, "", Client, "Accruals", outOrigAccruals, outAccrualsToChange, New Query("StaffId", StaffId, "AcrossAllSites", False), outError)
             If bResult = True Then
                 ' StaffId comes from the argument, not from the response. This lets the item sent
                 ' back by ReplaceAccrualsForStaffMember carry the id that was asked for. It is set
@@ -306,7 +306,7 @@ Partial Public Class Core
                 outAccrualsToChange.StaffId = StaffId
             End If
         Else
-            bResult = SendAPIQuery(Of AccrualsListItem)(Core.RequestType.Read, , Client, "Accruals", outOrigAccruals, New Query("StaffId", StaffId, "AcrossAllSites", False), outError)
+            bResult = SendAPIQuery(Of AccrualsListItem)(Core.RequestType.GET, "", Client, "Accruals", outOrigAccruals, New Query("StaffId", StaffId, "AcrossAllSites", False), outError)
             If bResult = True Then
                 outAccrualsToChange = JSONDeserialise(Of AccrualsListItem)(JSONSerialise(outOrigAccruals))
                 outOrigAccruals.StaffId = StaffId
@@ -334,7 +334,7 @@ Partial Public Class Core
         If RefreshLocalCopy.DoRefresh = True Then
             q.Parameters.Add(New QueryParameter("Refresh", "True"))
         End If
-        Dim bResult As Boolean = SendAPIQuery(Of Result(Of AccrualsListItem))(Core.RequestType.Update, AuditDescription,
+        Dim bResult As Boolean = SendAPIQuery(Of Result(Of AccrualsListItem))(Core.RequestType.POST, AuditDescription,
                     Client, "Accruals", result, q, outError)
 
         If RefreshLocalCopy.DoRefresh = True Then
@@ -358,7 +358,7 @@ Partial Public Class Core
                                        ByRef outError As String) As Boolean
 
         ' The date is sent as yyyy-MM-dd, so any time of day on AtEndOfDay is ignored.
-        Return SendAPIQuery(Of StaffAccrualBalances)(Core.RequestType.Read, , Client, "Accruals", outBalances, New Query("Balances", True, "AtEndOfDay", Format(AtEndOfDay, "yyyy-MM-dd"), "StaffId", StaffId), outError)
+        Return SendAPIQuery(Of StaffAccrualBalances)(Core.RequestType.GET, "", Client, "Accruals", outBalances, New Query("Balances", True, "AtEndOfDay", Format(AtEndOfDay, "yyyy-MM-dd"), "StaffId", StaffId), outError)
 
     End Function
 
@@ -366,7 +366,7 @@ Partial Public Class Core
                                        ByRef outBalances As SiteAccrualBalances,
                                        ByRef outError As String) As Boolean
 
-        Return SendAPIQuery(Of SiteAccrualBalances)(Core.RequestType.Read, , Client, "Accruals", outBalances, New Query("Balances", True, "AtEndOfDay", Format(AtEndOfDay, "yyyy-MM-dd")), outError)
+        Return SendAPIQuery(Of SiteAccrualBalances)(Core.RequestType.GET, "", Client, "Accruals", outBalances, New Query("Balances", True, "AtEndOfDay", Format(AtEndOfDay, "yyyy-MM-dd")), outError)
 
     End Function
 
@@ -377,7 +377,7 @@ Partial Public Class Core
 
         Dim result As String = ""
         ' The String result is not returned to the caller; only success or failure is.
-        Return SendAPIQuery(Of String)(Core.RequestType.Update, AuditDescription, Client, "Accruals", result, New Query("ReverseTimesheet", Format(TimesheetEndDate, "yyyy-MM-dd")), outError)
+        Return SendAPIQuery(Of String)(Core.RequestType.POST, AuditDescription, Client, "Accruals", result, New Query("ReverseTimesheet", Format(TimesheetEndDate, "yyyy-MM-dd")), outError)
 
     End Function
 
@@ -389,7 +389,7 @@ Partial Public Class Core
         Dim result As String = ""
         ' The entries are sent whole as JSON and tied to the timesheet's end date, formatted
         ' yyyy-MM-dd.
-        Return SendAPIQuery(Of String)(Core.RequestType.Update, AuditDescription, Client, "Accruals", result, New Query("Timesheet", JSONSerialise(Entries), "EndDate", Format(TimesheetEndDate, "yyyy-MM-dd")), outError)
+        Return SendAPIQuery(Of String)(Core.RequestType.POST, AuditDescription, Client, "Accruals", result, New Query("Timesheet", JSONSerialise(Entries), "EndDate", Format(TimesheetEndDate, "yyyy-MM-dd")), outError)
 
     End Function
 
@@ -406,7 +406,7 @@ Partial Public Class Core
         ' request is made.
         Dim q As New Query("UpdateBusinessName", True, "Description", BusinessDescription.Trim())
 
-        Return SendAPIQuery(Of String)(Core.RequestType.Update, AuditDescription, Client, "APIUsers", result, q, outError)
+        Return SendAPIQuery(Of String)(Core.RequestType.POST, AuditDescription, Client, "APIUsers", result, q, outError)
 
     End Function
 
@@ -420,9 +420,9 @@ Partial Public Class Core
         Dim bResult As Boolean
 
         If FASTER = True Then
-            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.Read, , Client, "Availability", outOrigAvailability, outAvailabilityToChange, , outError)
+            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.GET, "", Client, "Availability", outOrigAvailability, outAvailabilityToChange, New Query(), outError)
         Else
-            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.Read, , Client, "Availability", outOrigAvailability, , outError)
+            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.GET, "", Client, "Availability", outOrigAvailability, New Query(), outError)
             If bResult = True Then
                 outAvailabilityToChange = JSONDeserialise(Of AvailabilityList)(JSONSerialise(outOrigAvailability))
             End If
@@ -445,9 +445,9 @@ Partial Public Class Core
 
         If FASTER = True Then
             ' Only the date part of ExcludeEndDatesBefore is sent, as the EndDate parameter.
-            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.Read, , Client, "Availability", outOrigAvailability, outAvailabilityToChange, New Query("EndDate", Format(ExcludeEndDatesBefore, "yyyy-MM-dd")), outError)
+            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.GET, "", Client, "Availability", outOrigAvailability, outAvailabilityToChange, New Query("EndDate", Format(ExcludeEndDatesBefore, "yyyy-MM-dd")), outError)
         Else
-            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.Read, , Client, "Availability", outOrigAvailability, New Query("EndDate", Format(ExcludeEndDatesBefore, "yyyy-MM-dd")), outError)
+            bResult = SendAPIQuery(Of AvailabilityList)(Core.RequestType.GET, "", Client, "Availability", outOrigAvailability, New Query("EndDate", Format(ExcludeEndDatesBefore, "yyyy-MM-dd")), outError)
             If bResult = True Then
                 outAvailabilityToChange = JSONDeserialise(Of AvailabilityList)(JSONSerialise(outOrigAvailability))
             End If
@@ -489,7 +489,7 @@ Partial Public Class Core
         If RefreshLocalCopies.DoRefresh = True Then
             q.Parameters.Add(New QueryParameter("Refresh", "True"))
         End If
-        Dim bResult As Boolean = SendAPIQuery(Of Result(Of AvailabilityList))(Core.RequestType.Update, AuditDescription,
+        Dim bResult As Boolean = SendAPIQuery(Of Result(Of AvailabilityList))(Core.RequestType.POST, AuditDescription,
                     Client, "Availability", result, q, outError)
 
         outWarnings = New List(Of String)
@@ -522,7 +522,7 @@ Partial Public Class Core
 
     Public Function GetCustomisedAwards(ByVal Client As String, ByRef outCustomisedAwards As CustomisedAwards, ByRef outError As String) As Boolean
         Dim rlResult As New ResultList(Of CustomisedAwards)
-        Dim bResult As Boolean = SendAPIQuery(Of ResultList(Of CustomisedAwards))(Core.RequestType.Read, , Client, "CustomisedAwards", rlResult, New Query(), outError)
+        Dim bResult As Boolean = SendAPIQuery(Of ResultList(Of CustomisedAwards))(Core.RequestType.GET, "", Client, "CustomisedAwards", rlResult, New Query(), outError)
         If bResult Then
             ' An empty list gives a new CustomisedAwards rather than Nothing. When the list has
             ' several items, only the first is used.
@@ -543,7 +543,7 @@ Partial Public Class Core
     Public Function GetCustomisedAwardBatches(ByVal Client As String, ByRef outCustomisedAwardBatches As CustomisedAwardBatches, ByRef outError As String) As Boolean
         Dim rlResult As New ResultList(Of CustomisedAwards)
         ' This reads a list of CustomisedAwards, one per batch, rather than a batches object.
-        Dim bResult As Boolean = SendAPIQuery(Of ResultList(Of CustomisedAwards))(Core.RequestType.Read, , Client, "CustomisedAwards", rlResult, New Query("Batches", True), outError)
+        Dim bResult As Boolean = SendAPIQuery(Of ResultList(Of CustomisedAwards))(Core.RequestType.GET, "", Client, "CustomisedAwards", rlResult, New Query("Batches", True), outError)
         If bResult Then
             outCustomisedAwardBatches = New CustomisedAwardBatches()
             For i = 0 To rlResult.ReadItem.Items.Count - 1
@@ -558,7 +558,7 @@ Partial Public Class Core
 
     Public Function ReplaceCustomisedAwards(ByVal AuditDescription As String, ByVal Client As String, ByVal CustomisedAwards As CustomisedAwards, ByRef outError As String) As Boolean
         Dim result As Result(Of CustomisedAwards) = New Result(Of CustomisedAwards)()
-        Return SendAPIQuery(Of Result(Of CustomisedAwards))(Core.RequestType.Update, AuditDescription, Client, "CustomisedAwards", result, New Query("Replace", JSONSerialise(CustomisedAwards)), outError)
+        Return SendAPIQuery(Of Result(Of CustomisedAwards))(Core.RequestType.POST, AuditDescription, Client, "CustomisedAwards", result, New Query("Replace", JSONSerialise(CustomisedAwards)), outError)
     End Function
     Public Function ReplaceCustomisedAwards(ByVal AuditDescription As String, ByVal Client As String, ByVal SiteNames As List(Of String), ByVal CustomisedAwards As CustomisedAwards, ByRef outError As String) As Boolean
         Dim result As Result(Of CustomisedAwards) = New Result(Of CustomisedAwards)()
@@ -569,12 +569,12 @@ Partial Public Class Core
             ' as two sites.
             s &= If(i = 0, "", vbTab) & SiteNames(i)
         Next
-        Return SendAPIQuery(Of Result(Of CustomisedAwards))(Core.RequestType.Update, AuditDescription, Client, "CustomisedAwards", result, New Query("Replace", JSONSerialise(CustomisedAwards), "Sites", s), outError)
+        Return SendAPIQuery(Of Result(Of CustomisedAwards))(Core.RequestType.POST, AuditDescription, Client, "CustomisedAwards", result, New Query("Replace", JSONSerialise(CustomisedAwards), "Sites", s), outError)
     End Function
     Public Function ReplaceCustomisedAwardBatches(ByVal AuditDescription As String, ByVal Client As String, ByVal CustomisedAwardBatches As CustomisedAwardBatches, ByRef outError As String) As Boolean
         Dim result As Result(Of CustomisedAwardBatches) = New Result(Of CustomisedAwardBatches)()
         ' Batches and Replace are sent together so the server treats the JSON as a set of batches.
-        Return SendAPIQuery(Of Result(Of CustomisedAwardBatches))(Core.RequestType.Update, AuditDescription, Client, "CustomisedAwards", result, New Query("Batches", True, "Replace", JSONSerialise(CustomisedAwardBatches)), outError)
+        Return SendAPIQuery(Of Result(Of CustomisedAwardBatches))(Core.RequestType.POST, AuditDescription, Client, "CustomisedAwards", result, New Query("Batches", True, "Replace", JSONSerialise(CustomisedAwardBatches)), outError)
     End Function
 
     Public Function UpdateCustomisedAwards(ByVal auditDescription As String, ByVal client As String, ByVal origCustomisedAwards As CustomisedAwards, ByVal updatedCustomisedAwards As CustomisedAwards, ByRef outWarnings As List(Of String), ByRef outError As String) As Boolean
@@ -586,7 +586,7 @@ Partial Public Class Core
         ' With no change, True is returned without a request, and outWarnings is not assigned.
         If Not (jsonDiff.Replace(" ", "") = "{}") Then
             Dim q As Query = New Query("Update", jsonDiff)
-            Dim bResult As Boolean = SendAPIQuery(Of Result(Of CustomisedAwards))(RequestType.Update, auditDescription, client, "CustomisedAwards", rResult, q, outError)
+            Dim bResult As Boolean = SendAPIQuery(Of Result(Of CustomisedAwards))(RequestType.POST, auditDescription, client, "CustomisedAwards", rResult, q, outError)
             outWarnings = New List(Of String)
             For i = 0 To rResult.Warnings.Count - 1
                 outWarnings.Add(rResult.Warnings(i))

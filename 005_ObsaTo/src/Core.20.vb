@@ -5,8 +5,11 @@ Imports Newtonsoft.Json.Linq
 Imports System.Reflection
 Partial Public Class Core
 
+    ' Repeats START_ISODATE, START_OBJECTID in Core.vb (lines 9-17).
+#If False Then
     Private Const START_ISODATE As String = "ISODATE(" & Chr(34)
     Private Const START_OBJECTID As String = "OBJECTID(" & Chr(34)
+#End If
 
 
     ''' <summary>

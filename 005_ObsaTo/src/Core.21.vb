@@ -6,8 +6,11 @@ Imports ObsaTo.JSONParser
 
 Partial Public Class Core
 
+    ' Repeats START_ISODATE, START_OBJECTID in Core.vb (lines 9-17).
+#If False Then
     Private Const START_ISODATE As String = "ISODATE(" & Chr(34)
     Private Const START_OBJECTID As String = "OBJECTID(" & Chr(34)
+#End If
 
     ''' <summary>
     ''' Reads one scalar value and returns a String for strings and numbers (numbers stay as text),

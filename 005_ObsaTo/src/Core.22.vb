@@ -330,11 +330,11 @@ Partial Public Class Core
 #Region "JSON"
 
     Public Shared Function JSONSerialise(ByVal ToSerialise As Object, ByVal ParamArray DoNotSerialiseFieldNames() As String) As String
-        Return JSONSerialise_Intern(ForMongoDB:=True, ToSerialise:=ToSerialise, DoNotSerialiseFieldNames:=DoNotSerialiseFieldNames)
+        Return JSONSerialise_Intern(True, ToSerialise, DoNotSerialiseFieldNames)
     End Function
 
     Public Shared Function JSONSerialiseNonMongo(ByVal ToSerialise As Object, ByVal ParamArray DoNotSerialiseFieldNames() As String) As String
-        Return JSONSerialise_Intern(ForMongoDB:=False, ToSerialise:=ToSerialise, DoNotSerialiseFieldNames:=DoNotSerialiseFieldNames)
+        Return JSONSerialise_Intern(False, ToSerialise, DoNotSerialiseFieldNames)
     End Function
 
     Private Shared Function JSONSerialise_Intern(ByVal ForMongoDB As Boolean, ByVal ToSerialise As Object, ByVal ParamArray DoNotSerialiseFieldNames() As String) As String

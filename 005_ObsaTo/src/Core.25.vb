@@ -5,8 +5,11 @@ Imports System.IO
 Imports System.IO.Compression
 
 Partial Public Class Core
+    ' Repeats EXPIRED_TOKEN_TEXT, BUFFER_BYTES in Core.vb (lines 9-17).
+#If False Then
     Private Const EXPIRED_TOKEN_TEXT As String = "Forbidden" & vbNewLine & "Token is invalid or expired"
     Private Const BUFFER_BYTES As Integer = 1024 * 256
+#End If
 
     Private Function GetHTTPResponse(ByVal RequestType As RequestType,
                                      ByVal EndPoint As String,

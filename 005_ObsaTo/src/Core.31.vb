@@ -992,7 +992,7 @@ Partial Public Class Core
             End Get
         End Property
 
-        Public Property Item(index As Integer) As Object
+        Default Public Property Item(index As Integer) As Object Implements IAPIUnorderedUniqueList.Item
             Get
                 Return mItems.Item(index)
             End Get

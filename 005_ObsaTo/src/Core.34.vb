@@ -246,7 +246,7 @@ Partial Public Class Core
       ''' The key is reduced to its date part on both get and set, so a key with a time of day
       ''' reaches the same day as midnight.
       ''' </summary>
-      Property Item(key As Date) As Day
+      Default Property Item(key As Date) As Day
         Get
           Return mItems(key.Date)
         End Get
@@ -256,10 +256,16 @@ Partial Public Class Core
       End Property
 
       ''' <summary>
-      ''' This default property indexes by position and returns a date key, not a Day; use Item(key)
-      ''' to reach the Day for a date.
+      ''' This indexes by position and returns a date key, not a Day; so does Item(Integer). The
+      ''' default Item(key) reaches the Day for a date.
       ''' </summary>
-      Default ReadOnly Property Keys(ByVal index As Integer) As Date
+      ReadOnly Property Keys(ByVal index As Integer) As Date
+        Get
+          Return mItems.Keys(index)
+        End Get
+      End Property
+
+      Default ReadOnly Property Item(ByVal index As Integer) As Date
         Get
           Return mItems.Keys(index)
         End Get

@@ -26,7 +26,7 @@ Partial Public Class Core
         ' Get Flare Details from server
         If msFlareAPIKeySiteCode <> Client OrElse msFlareAPIKey = "" Then
             Dim APIKey As FlareAPIKey = Nothing
-            If Not SendAPIQuery(RequestType.HRDetails, "", Client, "FlareHR", APIKey,
+            If Not SendAPIQuery(RequestType.GET, "", Client, "FlareHR", APIKey,
                                 New Query("Live", (Not UseFlareSandbox).ToString), outError, "", Nothing, Nothing) Then
                 Return False
             End If
@@ -94,7 +94,7 @@ Partial Public Class Core
         ' Get Flare Details from server
         If msFlareAPIKeySiteCode <> Client OrElse msFlareAPIKey = "" Then
             Dim APIKey As FlareAPIKey = Nothing
-            If Not SendAPIQuery(RequestType.HRDetails, "", Client, "FlareHR", APIKey,
+            If Not SendAPIQuery(RequestType.GET, "", Client, "FlareHR", APIKey,
                                 New Query("Live", (Not UseFlareSandbox).ToString), outError, "", Nothing, Nothing) Then
                 Return False
             End If
@@ -137,7 +137,7 @@ Partial Public Class Core
         ' Get Flare Details from server
         If msFlareAPIKeySiteCode <> Client OrElse msFlareAPIKey = "" Then
             Dim APIKey As FlareAPIKey = Nothing
-            If Not SendAPIQuery(RequestType.HRDetails, "", Client, "FlareHR", APIKey, New Query("Live", (Not UseFlareSandbox).ToString), outError, "", Nothing, Nothing) Then
+            If Not SendAPIQuery(RequestType.GET, "", Client, "FlareHR", APIKey, New Query("Live", (Not UseFlareSandbox).ToString), outError, "", Nothing, Nothing) Then
                 Return False
             End If
             If APIKey.Error <> "" Then
@@ -212,7 +212,7 @@ Partial Public Class Core
             ' ignored, so a failed log never changes what this function returns.
             If mbFlareDebugging Then
                 Dim log = New Query("LogDebug", EndPoint, "IfMatch", IfMatch, "Request", PostData, "Response", outResponse)
-                SendAPIQuery(Of String)(RequestType.Update, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
+                SendAPIQuery(Of String)(RequestType.POST, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
             End If
 
             Return True
@@ -231,7 +231,7 @@ Partial Public Class Core
             If outError = "" Then outError = ex.Message
             If mbFlareDebugging Then
                 Dim log = New Query("LogDebug", EndPoint, "IfMatch", IfMatch, "Request", PostData, "Response", outError)
-                SendAPIQuery(Of String)(RequestType.Update, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
+                SendAPIQuery(Of String)(RequestType.POST, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
             End If
 
             Return False
@@ -282,7 +282,7 @@ Partial Public Class Core
 
             If mbFlareDebugging Then
                 Dim log = New Query("LogDebug", EndPoint, "ETag", outETag, "Response", outResponse)
-                SendAPIQuery(Of String)(RequestType.Update, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
+                SendAPIQuery(Of String)(RequestType.POST, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
 
             End If
 
@@ -301,7 +301,7 @@ Partial Public Class Core
             If outError = "" Then outError = ex.Message
             If mbFlareDebugging Then
                 Dim log = New Query("LogDebug", EndPoint, "ETag", outETag, "Response", outError)
-                SendAPIQuery(Of String)(RequestType.Update, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
+                SendAPIQuery(Of String)(RequestType.POST, "", Client, "FlareHR", "", log, "", "", Nothing, Nothing)
             End If
 
             Return False
@@ -380,7 +380,7 @@ Partial Public Class Core
 
     Public Function HR_GetDefaultContractTemplateLibrary(Client As String, SiteGroupId As Long, ByRef outAlreadyUsingContractTemplateLibraries As Boolean, ByRef outContractTemplateLibraryId As Long, ByRef outError As String) As Boolean
 
-        If Not SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outContractTemplateLibraryId,
+        If Not SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outContractTemplateLibraryId,
                                         New Query("Libraries", True.ToString, "Default", SiteGroupId.ToString), outError, "", Nothing, Nothing) Then
             Return False
         End If
@@ -394,7 +394,7 @@ Partial Public Class Core
 
     Public Function HR_GetContractTemplateLibraries(Client As String, ByRef outContractLibs As HRContractTemplateLibraryList, ByRef outError As String) As Boolean
 
-        Return SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outContractLibs, New Query("Libraries", True.ToString), outError, "", Nothing, Nothing)
+        Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outContractLibs, New Query("Libraries", True.ToString), outError, "", Nothing, Nothing)
 
     End Function
 
@@ -403,9 +403,9 @@ Partial Public Class Core
         ' the original. The fallback's serialise and deserialise round trip gives a deep copy, so
         ' nested lists are not shared.
         If FASTER Then ' Use new API call that gets two copies of same record
-            Return SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outOrigContractLib, outContractLibToChange, New Query("Libraries", True.ToString, "Id", ContractLibId.ToString), outError, "", Nothing)
+            Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outOrigContractLib, outContractLibToChange, New Query("Libraries", True.ToString, "Id", ContractLibId.ToString), outError, "", Nothing)
         Else ' Use standard API call, clone manually, locally
-            Dim bReturn = SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outOrigContractLib, New Query("Libraries", True.ToString, "Id", ContractLibId.ToString), outError, "", Nothing, Nothing)
+            Dim bReturn = SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outOrigContractLib, New Query("Libraries", True.ToString, "Id", ContractLibId.ToString), outError, "", Nothing, Nothing)
             If bReturn Then
                 outContractLibToChange = JSONDeserialise(Of HRContractTemplateLibrary)(JSONSerialise(outOrigContractLib))
             End If
@@ -430,7 +430,7 @@ Partial Public Class Core
 
         ' Only the fields that differ from a freshly constructed library are sent as the create
         ' payload.
-        Return SendAPIQuery(RequestType.Update, AuditDescription, Client, "HRContracts",
+        Return SendAPIQuery(RequestType.POST, AuditDescription, Client, "HRContracts",
                         outContractLibraryId, New Query("Libraries", True.ToString,
                         "Create", GetJSONDiff(New HRContractTemplateLibrary, NewLib)), outError, "", Nothing, Nothing)
 
@@ -464,7 +464,7 @@ Partial Public Class Core
         ' Asks the server to re-read the saved record into result.ReadItem, which saves the two
         ' extra reads that HR_GetContractTemplateLibrary would cost.
         If RefreshLocalCopies.DoRefresh Then query.Parameters.Add(New QueryParameter("Refresh", "True"))
-        Dim bReturn = SendAPIQuery(RequestType.Update, AuditDescription, Client, "HRContracts",
+        Dim bReturn = SendAPIQuery(RequestType.POST, AuditDescription, Client, "HRContracts",
                                               result, query, outError, "", Nothing, Nothing)
         ' Warnings are copied whether or not the update succeeded. On the no-change and no-write
         ' paths, outWarnings is never assigned.
@@ -512,13 +512,13 @@ Partial Public Class Core
 
     Public Function HR_GetContractTemplates(Client As String, ByRef outContractTemplates As HRContractTemplateList, ByRef outError As String) As Boolean
 
-        Return SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outContractTemplates, New Query("Templates", True.ToString), outError, "", Nothing, Nothing)
+        Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outContractTemplates, New Query("Templates", True.ToString), outError, "", Nothing, Nothing)
 
     End Function
 
     Public Function HR_GetContractTemplate(Client As String, ContractTemplateId As Long, ByRef outContractTemplate As HRContractTemplate, ByRef outError As String) As Boolean
 
-        Return SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outContractTemplate, New Query("Templates", True.ToString, "Id", ContractTemplateId.ToString), outError, "", Nothing, Nothing)
+        Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outContractTemplate, New Query("Templates", True.ToString, "Id", ContractTemplateId.ToString), outError, "", Nothing, Nothing)
 
     End Function
 
@@ -528,9 +528,9 @@ Partial Public Class Core
     ''' </summary>
     Public Function HR_GetContractTemplate(Client As String, ContractTemplateId As Long, ByRef outOrigContractTemplate As HRContractTemplate, ByRef outContractTemplateToChange As HRContractTemplate, ByRef outError As String) As Boolean
         If FASTER Then ' Use new API call that gets two copies of same record
-            Return SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outOrigContractTemplate, outContractTemplateToChange, New Query("Templates", True.ToString, "Id", ContractTemplateId.ToString), outError, "", Nothing)
+            Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outOrigContractTemplate, outContractTemplateToChange, New Query("Templates", True.ToString, "Id", ContractTemplateId.ToString), outError, "", Nothing)
         Else ' Use standard API call, clone manually, locally
-            Dim bReturn = SendAPIQuery(RequestType.HRDetails, "", Client, "HRContracts", outOrigContractTemplate, New Query("Templates", True.ToString, "Id", ContractTemplateId.ToString), outError, "", Nothing, Nothing)
+            Dim bReturn = SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outOrigContractTemplate, New Query("Templates", True.ToString, "Id", ContractTemplateId.ToString), outError, "", Nothing, Nothing)
             If bReturn Then
                 outContractTemplateToChange = JSONDeserialise(Of HRContractTemplate)(JSONSerialise(outOrigContractTemplate))
             End If

@@ -335,10 +335,15 @@ Partial Public Class Core
                 End Get
             End Property
             ''' <summary>
-            ''' This default indexer takes a position and returns the date key at that position, not
-            ''' the Day. Use Item(date) to get the Day itself.
+            ''' Takes a position and returns the date key at that position, not the Day; so does
+            ''' Item(Integer). The default Item(date) gets the Day itself.
             ''' </summary>
-            Default Public ReadOnly Property Keys(Index As Integer) As Date
+            Public ReadOnly Property Keys(Index As Integer) As Date
+                Get
+                    Return mItems.Keys(Index)
+                End Get
+            End Property
+            Default Public ReadOnly Property Item(Index As Integer) As Date
                 Get
                     Return mItems.Keys(Index)
                 End Get
@@ -348,7 +353,7 @@ Partial Public Class Core
             ''' at midnight of that day. Setting the same date twice replaces the earlier Day
             ''' instead of adding a second one.
             ''' </summary>
-            Public Property Item(key As Date) As Day
+            Default Public Property Item(key As Date) As Day
                 Get
                     Return mItems(key.Date)
                 End Get

@@ -978,7 +978,7 @@ Partial Public Class Core
             ''' Both get and set drop the time part of the key. Entries are stored per calendar
             ''' date, so 9:00 and 17:00 on the same day reach the same Day.
             ''' </summary>
-            Public Property Item(key As Date) As Day
+            Default Public Property Item(key As Date) As Day
                 Get
                     Return mItems(key.Date)
                 End Get
@@ -987,10 +987,15 @@ Partial Public Class Core
                 End Set
             End Property
             ''' <summary>
-            ''' This is the default property. Indexing a DayList by an Integer returns the date key
-            ''' at that position, not the Day. To get the Day itself, use Item with a date.
+            ''' Indexing by an Integer returns the date key at that position, not the Day; so does
+            ''' Item(Integer). The default Item(date) gets the Day itself.
             ''' </summary>
-            Default Public ReadOnly Property Keys(ByVal Index As Integer) As Date
+            Public ReadOnly Property Keys(ByVal Index As Integer) As Date
+                Get
+                    Return mItems.Keys(Index)
+                End Get
+            End Property
+            Default Public ReadOnly Property Item(ByVal Index As Integer) As Date
                 Get
                     Return mItems.Keys(Index)
                 End Get

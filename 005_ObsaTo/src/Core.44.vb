@@ -574,6 +574,12 @@ Partial Public Class Core
         ONBOARDING_POLICY
     End Enum
 
+    ' HR_ListStaffDocs sends the number of HEAD (0) as its Type.
+    <Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)>
+    Public Enum HRDocumentVersion
+        HEAD
+    End Enum
+
     <Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)>
     Public Enum HRDocumentType
         ''' <summary>
@@ -691,10 +697,20 @@ Partial Public Class Core
         [POST]
         [DELETE]
         [PUT]
+        [PATCH]
     End Enum
 #End Region
 
 #Region "Public Interfaces"
+    ' Markers only: the serialiser and the diff test for these list types with TypeOf.
+    <Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)>
+    Public Interface IAPIMongoList
+    End Interface
+
+    <Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)>
+    Public Interface IAPICustomMongoList
+    End Interface
+
     ''' <summary>
     ''' Items are passed as Object, so any type checking on Add and Insert is left to the
     ''' implementer.
@@ -707,6 +723,7 @@ Partial Public Class Core
         ''' LastIndexOf(item), but it cannot be passed as a method group.
         ''' </summary>
         ReadOnly Property LastIndexOf(item As Object) As Integer
+        Default Property Item(index As Integer) As Object
         Sub Add(ByVal item As Object)
 
         Sub RemoveAt(ByVal index As Integer)

@@ -68,7 +68,7 @@ Partial Public Class Core
 
     Public Function HR_DeleteContractTemplatePDFContent(AuditDescription As String, Client As String, ContractTemplateId As Long, ByRef outError As String) As Boolean
         If mbDoNotChangeDataOnServer Then Return True
-        Return SendAPIQuery(Of String)(RequestType.DELETE_, AuditDescription, Client, "HRContracts", "", New Query("DeletePDFContent", ContractTemplateId), outError)
+        Return SendAPIQuery(Of String)(RequestType.DELETE, AuditDescription, Client, "HRContracts", "", New Query("DeletePDFContent", ContractTemplateId), outError)
     End Function
 
     Public Function HR_CreateContractTemplate(AuditDescription As String, Client As String, ContractLibraryId As Long, NewContractTemplate As HRContractTemplate, ByRef outContractTemplateId As Long, ByRef outError As String) As Boolean
@@ -88,22 +88,22 @@ Partial Public Class Core
 
     Public Function HR_DeleteContractTemplate(AuditDescription As String, Client As String, ContractTemplateId As Long, ByRef outError As String) As Boolean
         If mbDoNotChangeDataOnServer Then Return True
-        Return SendAPIQuery(Of String)(RequestType.DELETE_, AuditDescription, Client, "HRContracts", "", New Query("DeleteTemplate", ContractTemplateId), outError)
+        Return SendAPIQuery(Of String)(RequestType.DELETE, AuditDescription, Client, "HRContracts", "", New Query("DeleteTemplate", ContractTemplateId), outError)
     End Function
 
     Public Function HR_GetContractsSent(Client As String, ByRef outContractsSent As HRContractList, ByRef outError As String) As Boolean
-        Return SendAPIQuery(RequestType.GET_, "", Client, "HRContracts", outContractsSent, New Query, outError)
+        Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outContractsSent, New Query, outError)
     End Function
 
     Public Function HR_GetContractSent(Client As String, ContractSentId As Long, ByRef outContractSent As HRContract, ByRef outError As String) As Boolean
-        Return SendAPIQuery(RequestType.GET_, "", Client, "HRContracts", outContractSent, New Query("Id", ContractSentId), outError)
+        Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outContractSent, New Query("Id", ContractSentId), outError)
     End Function
 
     Public Function HR_GetSentContractStatus(Client As String, StaffId As Long, UnfinalisedOnly As Boolean, ByRef outContractStatus As List(Of HRContractSentStatus), ByRef outError As String) As Boolean
         Dim Q As New Query("Sent", StaffId)
         If UnfinalisedOnly Then Q.Parameters.Add(New QueryParameter("Unfinalised", True))
         Dim result As HRContractStatusList = Nothing
-        If Not SendAPIQuery(RequestType.GET_, "", Client, "HRContracts", result, Q, outError) Then Return False
+        If Not SendAPIQuery(RequestType.GET, "", Client, "HRContracts", result, Q, outError) Then Return False
         ' An empty reply yields an empty list, not Nothing. Otherwise only the first item's Sent
         ' entries are returned.
         If result.Items.Count = 0 Then
@@ -128,7 +128,7 @@ Partial Public Class Core
     ' Callers will need to check the unfinalised collection, find the contract(s), and check that the workflow status includes them (and if
     ' not, check each one of the workflows in the status collection until they find the one relating to the user, and then respond accordingly.
     Public Function HR_GetUnfinalisedSentContracts(Client As String, ByRef outContractStatusList As HRContractStatusList, ByRef outError As String) As Boolean
-        Return SendAPIQuery(RequestType.GET_, "", Client, "HRContracts", outContractStatusList, New Query("Unfinalised", True), outError)
+        Return SendAPIQuery(RequestType.GET, "", Client, "HRContracts", outContractStatusList, New Query("Unfinalised", True), outError)
     End Function
 
     Public Function HR_WebServer_Only_MarkSentContractSignedByEmployee(SentContractId As Long, Name As String, Email As String, IPAddress As String, ByRef outError As String) As Boolean
@@ -279,22 +279,22 @@ Partial Public Class Core
 
     'Useful function to identify existence of custom field libraries for companies. If there is a custom field library that is the company's default, it will be returned. 
     Public Function HR_GetDefaultCustomFieldLibrary(Client As String, SiteGroupId As Long, ByRef outAlreadyUsingCustomFieldLibraries As Boolean, ByRef outCustomFieldLibraryId As Long, ByRef outError As String) As Boolean
-        If Not SendAPIQuery(RequestType.GET_, "", Client, "HRCustomFields", outCustomFieldLibraryId, New Query("Default", SiteGroupId), outError) Then Return False
+        If Not SendAPIQuery(RequestType.GET, "", Client, "HRCustomFields", outCustomFieldLibraryId, New Query("Default", SiteGroupId), outError) Then Return False
         ' The flag is True exactly when the returned library id is below 1.
         outAlreadyUsingCustomFieldLibraries = outCustomFieldLibraryId < 1
         Return True
     End Function
 
     Public Function HR_GetCustomFieldLibraries(Client As String, ByRef outCustomFieldLibs As HRCustomFieldLibraryList, ByRef outError As String) As Boolean
-        Return SendAPIQuery(RequestType.GET_, "", Client, "HRCustomFields", outCustomFieldLibs, New Query, outError)
+        Return SendAPIQuery(RequestType.GET, "", Client, "HRCustomFields", outCustomFieldLibs, New Query, outError)
     End Function
 
     Public Function HR_GetCustomFieldLibrary(Client As String, CustomFieldLibId As Long, ByRef outOrigCustomFieldLib As HRCustomFieldLibrary, ByRef outCustomFieldLibToChange As HRCustomFieldLibrary, ByRef outError As String) As Boolean
         ' This overload fills both out-parameters in one call.
         If FASTER Then
-            Return SendAPIQuery(RequestType.GET_, "", Client, "HRCustomFields", outOrigCustomFieldLib, outCustomFieldLibToChange, New Query("Id", CustomFieldLibId), outError)
+            Return SendAPIQuery(RequestType.GET, "", Client, "HRCustomFields", outOrigCustomFieldLib, outCustomFieldLibToChange, New Query("Id", CustomFieldLibId), outError)
         Else
-            Dim result As Boolean = SendAPIQuery(RequestType.GET_, "", Client, "HRCustomFields", outOrigCustomFieldLib, New Query("Id", CustomFieldLibId), outError)
+            Dim result As Boolean = SendAPIQuery(RequestType.GET, "", Client, "HRCustomFields", outOrigCustomFieldLib, New Query("Id", CustomFieldLibId), outError)
             If result Then
                 ' A JSON round trip gives a separate copy to edit, leaving the original for
                 ' diffing. On failure neither output is copied.

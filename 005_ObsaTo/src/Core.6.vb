@@ -16,7 +16,7 @@ Partial Public Class Core
     ' Diffing against a freshly constructed library sends only the fields that differ from the
     ' defaults.
     Dim Q As New Query("Libraries", True, "Create", GetJSONDiff(Of HRCustomFieldLibrary)(New HRCustomFieldLibrary(), NewLib))
-    Return SendAPIQuery(Of Long)(RequestType.JSONPost, AuditDescription, Client, "HRCustomFields",
+    Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, "HRCustomFields",
                                 outCustomFieldLibraryId, Q, outError)
   End Function
   Public Function HR_UpdateCustomFieldLibrary(AuditDescription As String, Client As String,
@@ -45,7 +45,7 @@ Partial Public Class Core
     ' Refresh asks the server to return the saved item in ReadItem, so no separate read is needed
     ' afterwards.
     If RefreshLocalCopies.DoRefresh Then Q.Parameters.Add(New QueryParameter("Refresh", "True"))
-    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HRCustomFieldLibrary))(RequestType.JSONPost, AuditDescription, Client, "HRCustomFields",
+    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HRCustomFieldLibrary))(RequestType.POST, AuditDescription, Client, "HRCustomFields",
                                     oResult, Q, outError)
     ' Warnings are copied whether or not the send succeeded, so a failed update can still return
     ' warnings.
@@ -86,7 +86,7 @@ Partial Public Class Core
   Public Function HR_GetDefaultCustomPlaceholderLibrary(Client As String, SiteGroupId As Long,
                                                         ByRef outAlreadyUsingCustomPlaceholderLibraries As Boolean,
                                                         ByRef outCustomPlaceholderLibraryId As Long, ByRef outError As String) As Boolean
-    If Not SendAPIQuery(Of Long)(RequestType.JSONGet, "", Client, ENDPOINT,
+    If Not SendAPIQuery(Of Long)(RequestType.GET, "", Client, ENDPOINT,
                                 outCustomPlaceholderLibraryId, New Query("Default", SiteGroupId), outError) Then Return False
     ' Any id below 1 is read as already using libraries. For example, 0 gives True and 7 gives
     ' False with id 7.
@@ -94,7 +94,7 @@ Partial Public Class Core
     Return True
   End Function
   Public Function HR_GetCustomPlaceholderLibraries(Client As String, ByRef outCustomPlaceholderLibs As HRCustomPlaceholderLibraryList, ByRef outError As String) As Boolean
-    Return SendAPIQuery(Of HRCustomPlaceholderLibraryList)(RequestType.JSONGet, "", Client, ENDPOINT,
+    Return SendAPIQuery(Of HRCustomPlaceholderLibraryList)(RequestType.GET, "", Client, ENDPOINT,
                                                            outCustomPlaceholderLibs, New Query, outError)
   End Function
   Public Function HR_GetCustomPlaceholderLibrary(Client As String, CustomPlaceholderLibId As Long,
@@ -103,10 +103,10 @@ Partial Public Class Core
     ' When FASTER is on, one request fills both the original and the editable copy. When it is
     ' off, the editable copy is a JSON round-trip copy of the original.
     If FASTER Then
-      Return SendAPIQuery(Of HRCustomPlaceholderLibrary)(RequestType.JSONGet, "", Client, ENDPOINT,
+      Return SendAPIQuery(Of HRCustomPlaceholderLibrary)(RequestType.GET, "", Client, ENDPOINT,
                                              outOrigCustomPlaceholderLib, outCustomPlaceholderLibToChange, New Query("Id", CustomPlaceholderLibId), outError)
     Else
-      If Not SendAPIQuery(Of HRCustomPlaceholderLibrary)(RequestType.JSONGet, "", Client, ENDPOINT,
+      If Not SendAPIQuery(Of HRCustomPlaceholderLibrary)(RequestType.GET, "", Client, ENDPOINT,
                                              outOrigCustomPlaceholderLib, New Query("Id", CustomPlaceholderLibId), outError) Then Return False
       outCustomPlaceholderLibToChange = JSONDeserialise(Of HRCustomPlaceholderLibrary)(JSONSerialise(outOrigCustomPlaceholderLib))
       Return True
@@ -118,7 +118,7 @@ Partial Public Class Core
     If mbDoNotChangeDataOnServer Then Return True
     If NewLib.Name = "" Then outError = "Name required for new Custom Placeholder Library" : Return False
     Dim Q As New Query("Libraries", True, "Create", GetJSONDiff(Of HRCustomPlaceholderLibrary)(New HRCustomPlaceholderLibrary(), NewLib))
-    Return SendAPIQuery(Of Long)(RequestType.JSONPost, AuditDescription, Client, ENDPOINT,
+    Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, ENDPOINT,
                                 outCustomPlaceholderLibraryId, Q, outError)
   End Function
   Public Function HR_UpdateCustomPlaceholderLibrary(AuditDescription As String, Client As String,
@@ -140,7 +140,7 @@ Partial Public Class Core
     ' With no original copy, the update is sent for Id "0".
     Dim Q As New Query("Libraries", True, "Update", JSONDiffs, "Id", If(OrigCustomPlaceholderLib Is Nothing, 0, OrigCustomPlaceholderLib.Mongo_Id).ToString)
     If RefreshLocalCopies.DoRefresh Then Q.Parameters.Add(New QueryParameter("Refresh", "True"))
-    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HRCustomPlaceholderLibrary))(RequestType.JSONPost, AuditDescription, Client, ENDPOINT,
+    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HRCustomPlaceholderLibrary))(RequestType.POST, AuditDescription, Client, ENDPOINT,
                                     oResult, Q, outError)
     outWarnings = New List(Of String)
     For n As Integer = 0 To oResult.Warnings.Count - 1
@@ -172,14 +172,14 @@ Partial Public Class Core
   Public Function HR_GetDefaultDocCatLib(Client As String, SiteGroupId As Long,
                                          ByRef outAlreadyUsingDocCatLibs As Boolean,
                                          ByRef outDocCatLibId As Long, ByRef outError As String) As Boolean
-    If Not SendAPIQuery(Of Long)(RequestType.JSONGet, "", Client, "HRDocCats",
+    If Not SendAPIQuery(Of Long)(RequestType.GET, "", Client, "HRDocCats",
                                          outDocCatLibId, New Query("Default", SiteGroupId), outError) Then Return False
     outAlreadyUsingDocCatLibs = (outDocCatLibId < 1)
     Return True
   End Function
   Public Function HR_GetDocCats(Client As String, ByRef outDocCats As List(Of String), ByRef outError As String) As Boolean
     Dim DocCatLibs As HRDocumentCategoryLibraryList = Nothing
-    If Not SendAPIQuery(Of HRDocumentCategoryLibraryList)(RequestType.JSONGet, "", Client, "HRDocCats",
+    If Not SendAPIQuery(Of HRDocumentCategoryLibraryList)(RequestType.GET, "", Client, "HRDocCats",
                                          DocCatLibs, New Query, outError) Then Return False
     ' Categories from every library are merged in first-seen order with duplicates dropped.
     ' Contains compares strings exactly, so "Payroll" found in two libraries appears once, while
@@ -195,7 +195,7 @@ Partial Public Class Core
     Return True
   End Function
   Public Function HR_GetDocCatLibs(Client As String, ByRef outDocCatLibs As HRDocumentCategoryLibraryList, ByRef outError As String) As Boolean
-    Return SendAPIQuery(Of HRDocumentCategoryLibraryList)(RequestType.JSONGet, "", Client, "HRDocCats",
+    Return SendAPIQuery(Of HRDocumentCategoryLibraryList)(RequestType.GET, "", Client, "HRDocCats",
                                          outDocCatLibs, New Query, outError)
   End Function
   Public Function HR_CreateDocCatLib(AuditDescription As String, Client As String, NewLib As HRDocumentCategoryLibrary, ByRef outDocCatLibId As Long, ByRef outError As String) As Boolean
@@ -204,17 +204,17 @@ Partial Public Class Core
     ' HRDocCats queries carry no "Libraries" flag, unlike the custom field, placeholder and
     ' onboarding endpoints. Adding it here would change the query that is sent.
     Dim Q As New Query("Create", GetJSONDiff(Of HRDocumentCategoryLibrary)(New HRDocumentCategoryLibrary(), NewLib))
-    Return SendAPIQuery(Of Long)(RequestType.JSONPost, AuditDescription, Client, "HRDocCats",
+    Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, "HRDocCats",
                                 outDocCatLibId, Q, outError)
   End Function
   Public Function HR_GetDocCatLib(Client As String, DocCatLibId As Long,
                                          ByRef outOrigDocCatLib As HRDocumentCategoryLibrary, ByRef outDocCatLibToChange As HRDocumentCategoryLibrary,
                                          ByRef outError As String) As Boolean
     If FASTER Then
-      Return SendAPIQuery(Of HRDocumentCategoryLibrary)(RequestType.JSONGet, "", Client, "HRDocCats",
+      Return SendAPIQuery(Of HRDocumentCategoryLibrary)(RequestType.GET, "", Client, "HRDocCats",
                                              outOrigDocCatLib, outDocCatLibToChange, New Query("Id", DocCatLibId.ToString), outError)
     Else
-      If Not SendAPIQuery(Of HRDocumentCategoryLibrary)(RequestType.JSONGet, "", Client, "HRDocCats",
+      If Not SendAPIQuery(Of HRDocumentCategoryLibrary)(RequestType.GET, "", Client, "HRDocCats",
                                              outOrigDocCatLib, New Query("Id", DocCatLibId.ToString), outError) Then Return False
       outDocCatLibToChange = JSONDeserialise(Of HRDocumentCategoryLibrary)(JSONSerialise(outOrigDocCatLib))
       Return True
@@ -239,7 +239,7 @@ Partial Public Class Core
     ' No "Libraries" flag is sent here either, to match the other HRDocCats queries.
     Dim Q As New Query("Update", JSONDiffs, "Id", If(OrigDocCatLib Is Nothing, 0, OrigDocCatLib.Mongo_Id).ToString)
     If RefreshLocalCopies.DoRefresh Then Q.Parameters.Add(New QueryParameter("Refresh", "True"))
-    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HRDocumentCategoryLibrary))(RequestType.JSONPost, AuditDescription, Client, "HRDocCats",
+    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HRDocumentCategoryLibrary))(RequestType.POST, AuditDescription, Client, "HRDocCats",
                                     oResult, Q, outError)
     outWarnings = New List(Of String)
     For n As Integer = 0 To oResult.Warnings.Count - 1
@@ -272,24 +272,24 @@ Partial Public Class Core
                                                          ByRef outOnboardingLibraryId As Long, ByRef outError As String) As Boolean
     ' The default lookup for onboarding goes through the "Libraries" path, unlike the placeholder
     ' and document category defaults.
-    If Not SendAPIQuery(Of Long)(RequestType.JSONGet, "", Client, "HROnboarding",
+    If Not SendAPIQuery(Of Long)(RequestType.GET, "", Client, "HROnboarding",
                                 outOnboardingLibraryId, New Query("Libraries", True, "Default", SiteGroupId), outError) Then Return False
     ' As elsewhere, an id below 1 means the site group already uses onboarding libraries.
     outAlreadyUsingOnboardingLibraries = (outOnboardingLibraryId < 1)
     Return True
   End Function
   Public Function HR_GetOnboardingTemplateLibraries(Client As String, ByRef outOnboardingLibs As HROnboardingLibraryList, ByRef outError As String) As Boolean
-    Return SendAPIQuery(Of HROnboardingLibraryList)(RequestType.JSONGet, "", Client, "HROnboarding",
+    Return SendAPIQuery(Of HROnboardingLibraryList)(RequestType.GET, "", Client, "HROnboarding",
                                                            outOnboardingLibs, New Query("Libraries", True), outError)
   End Function
   Public Function HR_GetOnboardingTemplateLibrary(Client As String, OnboardingLibId As Long,
                                                          ByRef outOrigOnboardingLib As HROnboardingLibrary, ByRef outOnboardingLibToChange As HROnboardingLibrary,
                                                          ByRef outError As String) As Boolean
     If FASTER Then
-      Return SendAPIQuery(Of HROnboardingLibrary)(RequestType.JSONGet, "", Client, "HROnboarding",
+      Return SendAPIQuery(Of HROnboardingLibrary)(RequestType.GET, "", Client, "HROnboarding",
                                              outOrigOnboardingLib, outOnboardingLibToChange, New Query("Libraries", True, "Id", OnboardingLibId), outError)
     Else
-      If Not SendAPIQuery(Of HROnboardingLibrary)(RequestType.JSONGet, "", Client, "HROnboarding",
+      If Not SendAPIQuery(Of HROnboardingLibrary)(RequestType.GET, "", Client, "HROnboarding",
                                              outOrigOnboardingLib, New Query("Libraries", True, "Id", OnboardingLibId), outError) Then Return False
       outOnboardingLibToChange = JSONDeserialise(Of HROnboardingLibrary)(JSONSerialise(outOrigOnboardingLib))
       Return True
@@ -300,7 +300,7 @@ Partial Public Class Core
     If mbDoNotChangeDataOnServer Then Return True
     If NewLib.Name = "" Then outError = "Name required for new Onboarding Workflow Library" : Return False
     Dim Q As New Query("Libraries", True, "Create", GetJSONDiff(Of HROnboardingLibrary)(New HROnboardingLibrary(), NewLib))
-    Return SendAPIQuery(Of Long)(RequestType.JSONPost, AuditDescription, Client, "HROnboarding",
+    Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, "HROnboarding",
                                 outOnboardingLibraryId, Q, outError)
   End Function
   Public Function HR_UpdateOnboardingTemplateLibrary(AuditDescription As String, Client As String,
@@ -322,7 +322,7 @@ Partial Public Class Core
     ' With no original copy, the update is sent for Id "0".
     Dim Q As New Query("Libraries", True, "Update", JSONDiffs, "Id", If(OrigOnboardingLib Is Nothing, 0, OrigOnboardingLib.Mongo_Id).ToString)
     If RefreshLocalCopies.DoRefresh Then Q.Parameters.Add(New QueryParameter("Refresh", "True"))
-    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HROnboardingLibrary))(RequestType.JSONPost, AuditDescription, Client, "HROnboarding",
+    Dim OpResult As Boolean = SendAPIQuery(Of Result(Of HROnboardingLibrary))(RequestType.POST, AuditDescription, Client, "HROnboarding",
                                     oResult, Q, outError)
     outWarnings = New List(Of String)
     For n As Integer = 0 To oResult.Warnings.Count - 1

@@ -78,7 +78,7 @@ Partial Public Class Core
         ' replaced.
         If RefreshLocalCopies.DoRefresh Then oQuery.Parameters.Add(New QueryParameter("Refresh", "True"))
 
-        Dim bReturn As Boolean = SendAPIQuery(Of Result(Of HROnboardingTemplate))(RequestType.UPDATE, AuditDescription, Client, "HROnboarding", oReturn, oQuery, outError, "", Nothing, Nothing)
+        Dim bReturn As Boolean = SendAPIQuery(Of Result(Of HROnboardingTemplate))(RequestType.POST, AuditDescription, Client, "HROnboarding", oReturn, oQuery, outError, "", Nothing, Nothing)
         ' The warnings list is rebuilt even when the call fails, so earlier warnings are never
         ' carried over.
         outWarnings = New List(Of String)
@@ -116,7 +116,7 @@ Partial Public Class Core
         Dim oQuery As New Query("Templates", True, "Create", GetJSONDiff(New HROnboardingTemplate, NewOnboardingTemplate), "LibraryId", OnboardingLibraryId)
 
         ' Creation uses the UPDATE request type. The server returns the new template id.
-        Return SendAPIQuery(Of Long)(RequestType.UPDATE, AuditDescription, Client, "HROnboarding", outOnboardingTemplateId, oQuery, outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, "HROnboarding", outOnboardingTemplateId, oQuery, outError, "", Nothing, Nothing)
     End Function
 
     Public Function HR_DeleteOnboardingTemplate(AuditDescription As String, Client As String, OnboardingTemplateId As Int64, ByRef outError As String) As Boolean
@@ -170,7 +170,7 @@ Partial Public Class Core
 
         ' Always sent as the "webserver" client with no audit description, whatever client the
         ' caller uses elsewhere.
-        Return SendAPIQuery(Of String)(RequestType.UPDATE, "", "webserver", "HROnboarding", "", New Query("SetComplete", OnboardingWorkflowId, "Stage", StageIndex, "Value", Complete, "IPAddress", IPAddress, "S3GUID", S3GUID), outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of String)(RequestType.POST, "", "webserver", "HROnboarding", "", New Query("SetComplete", OnboardingWorkflowId, "Stage", StageIndex, "Value", Complete, "IPAddress", IPAddress, "S3GUID", S3GUID), outError, "", Nothing, Nothing)
     End Function
 
     Public Function HR_CreateOnboardingWorkflowFromTemplate(AuditDescription As String, Client As String, ForStaffId As Int64, OnboardingTemplateId As Int64, OverrideTitle As String, OverrideStages As List(Of HROnboardingWorkflowStage), ByRef outOnboardingWorkflowId As Long, ByRef outError As String) As Boolean
@@ -191,7 +191,7 @@ Partial Public Class Core
         sOverrideStagesJSON &= "]"
         oQuery.Parameters.Add(New QueryParameter("OverrideStages", sOverrideStagesJSON))
 
-        If Not SendAPIQuery(Of String)(RequestType.UPDATE, AuditDescription, Client, "HROnboarding", sJSON, oQuery, outError, "", Nothing, Nothing) Then Return False
+        If Not SendAPIQuery(Of String)(RequestType.POST, AuditDescription, Client, "HROnboarding", sJSON, oQuery, outError, "", Nothing, Nothing) Then Return False
 
         ' The response must be a numeric string. CLng throws on anything else.
         outOnboardingWorkflowId = CLng(sJSON)
@@ -253,7 +253,7 @@ Partial Public Class Core
         ' Diffing against a new default org chart sends only the fields the caller set.
         Dim oQuery As New Query("OrgCharts", True, "Create", GetJSONDiff(New HROrgChart, NewOrgChart))
 
-        Return SendAPIQuery(Of Long)(RequestType.UPDATE, AuditDescription, Client, "HROrgCharts", outOrgChartId, oQuery, outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, "HROrgCharts", outOrgChartId, oQuery, outError, "", Nothing, Nothing)
     End Function
 
     Public Function HR_UpdateOrgChart(AuditDescription As String, Client As String, ByRef OrigOrgChart As HROrgChart, ByRef UpdatedOrgChart As HROrgChart, ByRef RefreshLocalCopies As LocalCopyRefresh, ByRef outWarnings As List(Of String), ByRef outError As String) As Boolean
@@ -279,7 +279,7 @@ Partial Public Class Core
 
         If RefreshLocalCopies.DoRefresh Then oQuery.Parameters.Add(New QueryParameter("Refresh", "True"))
 
-        Dim bReturn As Boolean = SendAPIQuery(Of Result(Of HROrgChart))(RequestType.UPDATE, AuditDescription, Client, "HROrgCharts", oReturn, oQuery, outError, "", Nothing, Nothing)
+        Dim bReturn As Boolean = SendAPIQuery(Of Result(Of HROrgChart))(RequestType.POST, AuditDescription, Client, "HROrgCharts", oReturn, oQuery, outError, "", Nothing, Nothing)
         outWarnings = New List(Of String)
         For i As Integer = 0 To oReturn.Warnings.Count - 1
             outWarnings.Add(oReturn.Warnings.Item(i))
@@ -343,7 +343,7 @@ Partial Public Class Core
 
         Dim oQuery As New Query("OrgChartEntries", True, "Create", GetJSONDiff(New HROrgChartEntry, NewOrgChartEntry), "OrgChartId", OrgChartId)
 
-        Return SendAPIQuery(Of Long)(RequestType.UPDATE, AuditDescription, Client, "HROrgCharts", outOrgChartEntryId, oQuery, outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, "HROrgCharts", outOrgChartEntryId, oQuery, outError, "", Nothing, Nothing)
     End Function
 
     Public Function HR_CreateOrgChartEntries(AuditDescription As String, Client As String, OrgChartId As Int64, NewOrgChartEntries As HROrgChartDetails, ByRef outOrgChartEntryId As Long, ByRef outError As String) As Boolean
@@ -365,7 +365,7 @@ Partial Public Class Core
         ' The diff is built again here, so large batches are serialised twice.
         Dim oQuery As New Query("OrgChartEntries", True, "CreateEntries", GetJSONDiff(New HROrgChartDetails, NewOrgChartEntries), "OrgChartId", OrgChartId)
 
-        Return SendAPIQuery(Of Long)(RequestType.UPDATE, AuditDescription, Client, "HROrgCharts", outOrgChartEntryId, oQuery, outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of Long)(RequestType.POST, AuditDescription, Client, "HROrgCharts", outOrgChartEntryId, oQuery, outError, "", Nothing, Nothing)
     End Function
 
 #End Region

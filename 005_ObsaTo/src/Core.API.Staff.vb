@@ -55,7 +55,7 @@ Partial Public Class Core
             ' is needed.
             Query.Parameters.Add(New QueryParameter("Refresh", "True"))
         End If
-        Dim resp As Boolean = SendAPIQuery(Of Result(Of StaffWithNotes))(RequestType.Update, AuditDescription, Client, "Staff", ResultWrapper, Query, outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of Result(Of StaffWithNotes))(RequestType.POST, AuditDescription, Client, "Staff", ResultWrapper, Query, outError, "", Nothing, Nothing)
         If resp Then
             If RefreshLocalCopies.DoRefresh Then
                 ' When the read-back fails, the update itself has still been sent and resp stays
@@ -108,13 +108,13 @@ Partial Public Class Core
     '/// <remarks>Use APIClone() to ensure the user can make changes to outStaffToChange without altering the state of outStaff</remarks>
     Public Function GetStaff(ByVal Client As String, ByRef outOrigStaff As StaffList, ByRef outStaffToChange As StaffList, ByRef outError As String) As Boolean
         If FASTER Then
-            Dim resp As Boolean = SendAPIQuery(Of StaffList)(RequestType.Read, "", Client, "Staff", outOrigStaff, outStaffToChange, New Query, outError, "", Nothing)
+            Dim resp As Boolean = SendAPIQuery(Of StaffList)(RequestType.GET, "", Client, "Staff", outOrigStaff, outStaffToChange, New Query, outError, "", Nothing)
             ' Both lists are sorted, so the editable copy keeps the same order as the original and
             ' a later diff compares like with like.
             If resp Then outOrigStaff.SortTerminatedLast() : outStaffToChange.SortTerminatedLast()
             Return resp
         Else
-            Dim resp As Boolean = SendAPIQuery(Of StaffList)(RequestType.Read, "", Client, "Staff", outOrigStaff, New Query, outError, "", Nothing, Nothing)
+            Dim resp As Boolean = SendAPIQuery(Of StaffList)(RequestType.GET, "", Client, "Staff", outOrigStaff, New Query, outError, "", Nothing, Nothing)
             If resp Then
                 ' Sorting happens before the clone, so outStaffToChange inherits the
                 ' terminated-last order.
@@ -137,7 +137,7 @@ Partial Public Class Core
         ' independent of the current culture.
         Dim Query As New Query("DetailList", Format(ExcludeStaffTerminatedBefore, "yyyy-MM-dd"))
         Dim detail As StaffDetailList_Internal = Nothing
-        Dim resp As Boolean = SendAPIQuery(Of StaffDetailList_Internal)(RequestType.Read, "", Client, "Staff", detail, Query, outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of StaffDetailList_Internal)(RequestType.GET, "", Client, "Staff", detail, Query, outError, "", Nothing, Nothing)
         If resp Then
             outStaffDetail = New StaffDetailList
             For i As Integer = 0 To detail.Items.Count - 1
@@ -164,7 +164,7 @@ Partial Public Class Core
             If s <> "" Then s &= vbTab
             s &= Pack(FieldsToCheck(i))
         Next
-        Return SendAPIQuery(Of FieldsNotSet)(RequestType.Read, "", Client, "Staff", outResult, New Query("GetMissingFields", s), outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of FieldsNotSet)(RequestType.GET, "", Client, "Staff", outResult, New Query("GetMissingFields", s), outError, "", Nothing, Nothing)
     End Function
     Private Function Pack(details As FieldNotSetDetails)
         ' Fields in the StaffDetail collection get a "detail." prefix; all others go by their bare
@@ -176,7 +176,7 @@ Partial Public Class Core
         ' The cut-off date uses the same yyyy-MM-dd text form as GetStaffDetail.
         Dim Query As New Query("HRStaffList", Format(ExcludeStaffTerminatedBefore, "yyyy-MM-dd"))
         Dim detail As StaffHRList_Internal = Nothing
-        Dim resp As Boolean = SendAPIQuery(Of StaffHRList_Internal)(RequestType.Read, "", Client, "Staff", detail, Query, outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of StaffHRList_Internal)(RequestType.GET, "", Client, "Staff", detail, Query, outError, "", Nothing, Nothing)
         If resp Then
             outHRStaffList = New HRStaffList
             For i As Integer = 0 To detail.Items.Count - 1
@@ -196,7 +196,7 @@ Partial Public Class Core
     Public Function GetArchivedStaff(ByVal Client As String, ByRef outArchivedStaff As StaffList, ByRef outError As String) As Boolean
         ' The result is deserialised as a StaffList, so any archive fields that StaffList does not
         ' declare are dropped.
-        Return SendAPIQuery(Of StaffList)(RequestType.Read, "", Client, "Staff", outArchivedStaff, New Query("FromArchive", True), outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of StaffList)(RequestType.GET, "", Client, "Staff", outArchivedStaff, New Query("FromArchive", True), outError, "", Nothing, Nothing)
     End Function
 
     '/// <summary>
@@ -212,7 +212,7 @@ Partial Public Class Core
     '/// <remarks>Use APIClone() to ensure the user can make changes to outStaffToChange without altering the state of outStaff</remarks>
     Public Function GetStaffWithDepartments(ByVal Client As String, ByRef outOrigStaff As StaffList, ByRef outStaffToChange As StaffList, ByRef outDepartments As Departments, ByRef outError As String) As Boolean
         Dim wrapper As New StaffWithExtras
-        Dim resp As Boolean = SendAPIQuery(Of StaffWithExtras)(RequestType.Read, "", Client, "Staff", wrapper, New Query("DepartmentsAlso", True), outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of StaffWithExtras)(RequestType.GET, "", Client, "Staff", wrapper, New Query("DepartmentsAlso", True), outError, "", Nothing, Nothing)
         If resp Then
             outOrigStaff = wrapper.Staff
             outOrigStaff.SortTerminatedLast()
@@ -237,7 +237,7 @@ Partial Public Class Core
     '// <remarks>Uses settings info</remarks>
     Public Function GetStaffWithStates(ByVal Client As String, ByRef outStaff As StaffListWithStates, ByRef outError As String) As Boolean
         Dim wrapper As New StaffWithExtras
-        Dim resp As Boolean = SendAPIQuery(Of StaffWithExtras)(RequestType.Read, "", Client, "Staff", wrapper, New Query("IncludeStates", True), outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of StaffWithExtras)(RequestType.GET, "", Client, "Staff", wrapper, New Query("IncludeStates", True), outError, "", Nothing, Nothing)
         If resp Then
             outStaff = wrapper.StaffWithStates
             ' The server may omit the states list. An empty list is substituted so callers need
@@ -258,7 +258,7 @@ Partial Public Class Core
     '/// <remarks>Uses settings info</remarks>
     Public Function GetStaffWithStatesAndPayGroups(ByVal Client As String, ByRef outStaff As StaffListWithStates, ByRef outPayGroups As PayGroups, ByRef outError As String) As Boolean
         Dim wrapper As New StaffWithExtras
-        Dim resp As Boolean = SendAPIQuery(Of StaffWithExtras)(RequestType.Read, "", Client, "Staff", wrapper, New Query("IncludeStates", True, "PayGroupsAlso", True), outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of StaffWithExtras)(RequestType.GET, "", Client, "Staff", wrapper, New Query("IncludeStates", True, "PayGroupsAlso", True), outError, "", Nothing, Nothing)
         If resp Then
             outPayGroups = wrapper.PayGroups
             ' Missing pay groups are replaced with an empty collection, as are missing states
@@ -301,7 +301,7 @@ Partial Public Class Core
         If RefreshLocalCopies.DoRefresh Then
             Query.Parameters.Add(New QueryParameter("Refresh", "True"))
         End If
-        Dim resp As Boolean = SendAPIQuery(Of Result(Of StaffList))(RequestType.Update, AuditDescription, Client, "Staff", ResultWrapper, Query, outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of Result(Of StaffList))(RequestType.POST, AuditDescription, Client, "Staff", ResultWrapper, Query, outError, "", Nothing, Nothing)
         ' A new warnings list is always assigned, even when the request returns False.
         outWarnings = New List(Of String)
         For i = 0 To ResultWrapper.Warnings.Count - 1
@@ -346,7 +346,7 @@ Partial Public Class Core
         If RefreshLocalCopy.DoRefresh Then
             Query.Parameters.Add(New QueryParameter("Refresh", "True"))
         End If
-        Dim resp As Boolean = SendAPIQuery(Of Result(Of StaffList))(RequestType.Update, AuditDescription, Client, "Staff", ResultWrapper, Query, outError, "", Nothing, Nothing)
+        Dim resp As Boolean = SendAPIQuery(Of Result(Of StaffList))(RequestType.POST, AuditDescription, Client, "Staff", ResultWrapper, Query, outError, "", Nothing, Nothing)
         ' A new warnings list is always assigned, even when the request returns False.
         outWarnings = New List(Of String)
         For i = 0 To ResultWrapper.Warnings.Count - 1
@@ -441,7 +441,7 @@ Partial Public Class Core
             Join &= vbTab & SitesToRemove(i)
         Next
         Dim q As New Query("ValidateSiteRemoval", Join, "StaffId", StaffId)
-        Return SendAPIQuery(Of StaffSiteUsage)(RequestType.Read, "", Client, "Staff", outStaffSiteUsage, q, outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of StaffSiteUsage)(RequestType.GET, "", Client, "Staff", outStaffSiteUsage, q, outError, "", Nothing, Nothing)
     End Function
 
     '/// <summary>
@@ -456,7 +456,7 @@ Partial Public Class Core
     Public Function GetStaffAudit(ByVal Client As String, ByVal StaffId As Long, ByRef outAudit As AuditList, ByRef outError As String) As Boolean
         ' The audit is read through the same "Staff" endpoint, selected by the "Get_Audit"
         ' parameter.
-        Return SendAPIQuery(Of AuditList)(RequestType.Read, "", Client, "Staff", outAudit, New Query("Id", CStr(StaffId), "Get_Audit", "true"), outError, "", Nothing, Nothing)
+        Return SendAPIQuery(Of AuditList)(RequestType.GET, "", Client, "Staff", outAudit, New Query("Id", CStr(StaffId), "Get_Audit", "true"), outError, "", Nothing, Nothing)
     End Function
 
     Public Function HR_UploadFile(ByVal AuditDescription As String, ByVal Client As String, ByVal Type As HRDocumentType, ByVal DocumentId As Long, ByVal Bytes() As Byte, ByRef Callback As Progress, ByRef outError As String) As Boolean

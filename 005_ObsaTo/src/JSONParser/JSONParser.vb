@@ -28,7 +28,7 @@ Namespace JSONParser
     Public Class JSONObject
         Private mItems As New List(Of JSONPair)
 
-        Default Public Property Items(ByVal Index As Integer) As JSONPair
+        Default Public Property Item(ByVal Index As Integer) As JSONPair
             Get
                 Return mItems.Item(Index)
             End Get
@@ -39,7 +39,7 @@ Namespace JSONParser
 
         ' Gets or sets an elements value in the JSONObject
         ' If the element doesn't already exist, it will be automatically added
-        Default Public Property Items(ByVal Name As String) As JSONValue
+        Default Public Property Item(ByVal Name As String) As JSONValue
             Get
                 For I As Integer = 0 To mItems.Count - 1
                     If mItems(I).Name = Name Then Return mItems(I).Value
@@ -92,7 +92,7 @@ Namespace JSONParser
                         Else
                             ' Unwraps the JSONValue so that the next segment sees the raw
                             ' JSONObject, JSONArray or scalar.
-                            tJsonValue = DirectCast(tJsonValue, JSONArray).Items(intIndex).Value
+                            tJsonValue = DirectCast(tJsonValue, JSONArray).Item(intIndex).Value
                         End If
                     Else
                         Throw New Exception("JSONArray not found at position " & I + 1 & " in JPath")
@@ -239,7 +239,7 @@ Namespace JSONParser
 
         Private mItems As New List(Of JSONValue)
 
-        Default Public Property Items(ByVal Index As Integer) As JSONValue
+        Default Public Property Item(ByVal Index As Integer) As JSONValue
             Get
                 Return mItems.Item(Index)
             End Get
