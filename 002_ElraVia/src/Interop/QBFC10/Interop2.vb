@@ -116,5 +116,7 @@ Namespace Interop.QBFC10
 		wtSalaryRegular = 8
 		wtSalarySick = 9
 		wtSalaryVacation = 10
+		wtTips = 11
+		wtDirectDeposit = 12
 	End Enum
 End Namespace
