@@ -220,7 +220,7 @@ Partial Module AccrualComparers
                                                           thisWeekOnly)
         Next s
 
-        StartupHelpers.StartupTasks.ClosePrintingPrompt(frmtarget, True, True)
+        StartupHelpers.StartupTasks.ShowNoMainSite(frmtarget, True, True)
         ' When the timesheet is fortnightly, the title date is dteWeekStart even if some sites are
         ' processed weekly.
         str_v = StringTable.StringTable.GetMessageText(370862) & Format(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, dteWeekStart, Site_Start_Date),

@@ -320,7 +320,7 @@ Partial Module AccrualComparers
         Next
 
         ' This is reached only when every site's timesheet was read.
-        Call StartupHelpers.StartupTasks.CommonScreenFunctions(aoParent, True, False)  'back to Normal
+        Call StartupHelpers.StartupTasks.ShowNoMainSite(aoParent, True, False)  'back to Normal
 
         ' With no sections, the user is told and False is returned, leaving the ByRef outputs
         ' unchanged.

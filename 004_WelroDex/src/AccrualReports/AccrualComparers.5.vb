@@ -148,8 +148,8 @@ Partial Module AccrualComparers
             site = Nothing
         Next
 
-        If _comodFiles.GarviDex.PayrollFormat = enmPayrollFormat.MeridianImport Then
-            StartupHelpers.StartupTasks.StartSheetLoading(f, True, True)
+        If _comodFiles.GarviDex.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO Then
+            StartupHelpers.StartupTasks.ShowNoMainSite(f, True, True)
 
             Dim Mer_AlsaTia As New clDalsaLio(ToDate)
 
@@ -221,7 +221,7 @@ Partial Module AccrualComparers
         ' An empty list shows a message and returns False before any column dialog opens.
         If submittedItems.Count < 1 Then
             modMessageBox.Show(f, "", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StartupHelpers.StartupTasks.StartSheetLoading(f, True, True)
+            StartupHelpers.StartupTasks.ShowNoMainSite(f, True, True)
             Return False
         End If
 
@@ -255,11 +255,11 @@ Partial Module AccrualComparers
             report.StripEmptyColumns()
             exceptionReport = report
 
-            StartupHelpers.StartupTasks.StartSheetLoading(f, True, True)
+            StartupHelpers.StartupTasks.ShowNoMainSite(f, True, True)
             Return True
         Else
             modMessageBox.Show(f, "", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StartupHelpers.StartupTasks.StartSheetLoading(f, True, True)
+            StartupHelpers.StartupTasks.ShowNoMainSite(f, True, True)
             Return False
         End If
     End Function

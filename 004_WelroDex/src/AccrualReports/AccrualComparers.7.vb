@@ -113,11 +113,11 @@ Partial Module AccrualComparers
         ' Column styles are applied only when real rows exist; otherwise one placeholder row with
         ' five cells is added so the section still prints.
         If section.Rows.Count > 0 Then
-            section.ApplyColumnStyle(0, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.Full)
-            section.ApplyColumnStyle(1, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.Full)
-            section.ApplyColumnStyle(2, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.Full)
-            section.ApplyColumnStyle(3, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.Full)
-            section.ApplyColumnStyle(4, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.Full)
+            section.ApplyColumnStyle(0, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.ALL)
+            section.ApplyColumnStyle(1, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.ALL)
+            section.ApplyColumnStyle(2, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.ALL)
+            section.ApplyColumnStyle(3, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.ALL)
+            section.ApplyColumnStyle(4, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.ALL)
         Else
             grRow = New clPrintData.RowDetail(20, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
             grRow.Cells.AddText(CStr(LookupString(520870)), , , , False, Nothing)

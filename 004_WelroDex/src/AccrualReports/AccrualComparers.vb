@@ -237,5 +237,32 @@ Partial Module AccrualComparers
         Return True
     End Function
 
+    Friend Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function CompareTimes(ByVal first As Object, ByVal second As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.CompareTimes(first, second)
+    End Function
+
+    Friend Function CountStaffEntries(ByVal entries As Object) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CountStaffEntries(entries)
+    End Function
+
+    Friend Function FindStaffIndex(ByVal staffList As Object, ByVal staffName As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.FindStaffIndex(staffList, staffName, IncludeTerminated)
+    End Function
+
+    Friend Function GetTimesheetStartDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetStartDate(timesheet)
+    End Function
+
+    Friend Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Function IsFormOpen(ByVal form As Object) As Boolean
+        Return Global.App.RosterHelpers.IsFormOpen(form)
+    End Function
 End Module
 End Namespace

@@ -36,5 +36,29 @@ Public Class RosterEntry
 
 End Class
 Public Delegate Sub DateSelectedHandler(ByVal DayText As String, ByVal DateText As String)
+
+    Friend Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Function CountStaffEntries(ByVal entries As Object) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CountStaffEntries(entries)
+    End Function
+
+    Friend Function GetOverlapMinutes(ByVal a As Object, ByVal b As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.GetOverlapMinutes(a, b)
+    End Function
+
+    Friend Function ParseDate(ByVal a As Object) As Date
+        Return Global.RosterPrinting2.RosterPrintHelper.ParseDate(a)
+    End Function
+
+    Friend Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
+    End Function
 End Module
 End Namespace

@@ -127,7 +127,7 @@ Partial Module RosterHelpers
             ' The main site with no command-line arguments goes back to the original session
             ' before reloading.
             If SiteName = _comodFiles.Access.MainSiteName AndAlso My.Application.CommandLineArgs.Count = 0 Then
-                StartupHelpers.StartupTasks.ReturnToOriginalSite(frm, False, True)
+                StartupHelpers.StartupTasks.ShowNoMainSite(frm, False, True)
                 LoadSite(frm, False, New clAccess.Site, Cloud.Session.modSession.OrigUsername, False)
             Else
                 LoadSite(frm, True, New clAccess.Site, Cloud.Session.modSession.OrigUsername, False)
@@ -135,7 +135,7 @@ Partial Module RosterHelpers
             SiteName = _comodFiles.Access.MainSiteName
         ElseIf SiteName = _comodFiles.AppCredentials.Username OrElse SiteName = _comodFiles.Access.MainSiteName Then
             If My.Application.CommandLineArgs.Count = 0 Then
-                StartupHelpers.StartupTasks.ReturnToOriginalSite(frm, False, True)
+                StartupHelpers.StartupTasks.ShowNoMainSite(frm, False, True)
                 LoadSite(frm, True, New clAccess.Site, Cloud.Session.modSession.OrigUsername, False)
             End If
         Else

@@ -232,5 +232,20 @@ Partial Friend Class AvailabilityForm
 
 #End Region
 
+    Friend Shared Function ConvertAvailabilityEntry(ByVal StaffId As Long, ByVal item As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertAvailabilityEntry(StaffId, item)
+    End Function
+
+    Friend Shared Function IsPayrollMode() As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsPayrollMode()
+    End Function
+
+    Friend Shared Function IsStaffTerminated(ByVal item As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsStaffTerminated(item)
+    End Function
+
+    Friend Shared Function GetTypeComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, AvailabilityForm).cboType
+    End Function
 End Class
 End Namespace

@@ -149,6 +149,21 @@ Friend Class ButtonListPanel
         End Set
     End Property
 
+    ''' <summary>
+    ''' The text of the selected item, as SelectedItem(RaiseEvents): panel(True) = "x" selects "x"
+    ''' and tells the handlers.
+    ''' </summary>
+    <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
+    <Browsable(False)>
+    Default Public Property Item(RaiseEvents As Boolean) As String
+        Get
+            Return SelectedItem(RaiseEvents)
+        End Get
+        Set(value As String)
+            SelectedItem(RaiseEvents) = value
+        End Set
+    End Property
+
     'Sets or retrieves the item data of the selected item
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     <Browsable(False)>

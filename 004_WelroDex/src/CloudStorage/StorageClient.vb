@@ -347,7 +347,7 @@ readMore:
         ''' </summary>
         Private Function GetSigningKey(ByVal dateText As String) As Byte()
 
-            Dim secretKey() As Byte = System.Text.Encoding.UTF8.GetBytes(GetMessageText(209414) + AwsCredentials.CredentialLoader.SecretAccessKey)
+            Dim secretKey() As Byte = System.Text.Encoding.UTF8.GetBytes(GetMessageText(209414) + AwsCredentials.CredentialLoader.AccessKey)
             Dim dateKey() As Byte = HmacSha256(dateText, secretKey)
             Dim regionKey() As Byte = HmacSha256(GetMessageText(209426), dateKey)
             Dim serviceKey() As Byte = HmacSha256(GetMessageText(209458), regionKey)

@@ -143,7 +143,7 @@ Partial Module RosterHelpers
                 server = PageIndexes(accountName).Title
                 siteName = PageIndexes(accountName).LookupKey
                 password = PageIndexes(accountName).Owner
-                result = StartupHelpers.StartupTasks.ConnectSite(Nothing, server & CStr(GetStringById(210402)), _comodFiles.Paths(server & CStr(GetStringById(210402)), siteName), siteName, password, False)
+                result = StartupHelpers.StartupTasks.ConnectToSite(Nothing, server & CStr(GetStringById(210402)), _comodFiles.Paths(server & CStr(GetStringById(210402)), siteName), siteName, password, False)
                 Return result
             Catch ex As Exception
             End Try
@@ -192,7 +192,7 @@ Partial Module RosterHelpers
                 payrollSite = Nothing
                 ' If ConnectSite throws, loaded stays True.
                 Try
-                    loaded = StartupHelpers.StartupTasks.ConnectSite(Nothing, server & CStr(GetStringById(210402)), _comodFiles.Paths(server & CStr(GetStringById(210402)), siteName), siteName, password, False)
+                    loaded = StartupHelpers.StartupTasks.ConnectToSite(Nothing, server & CStr(GetStringById(210402)), _comodFiles.Paths(server & CStr(GetStringById(210402)), siteName), siteName, password, False)
                 Catch ex As Exception
                 End Try
             End If
@@ -203,7 +203,7 @@ Partial Module RosterHelpers
             Else
                 accessSite = _comodFiles.Access.Sites(siteIndex)
                 ' The ConnectSite result is not kept, so this branch returns True.
-                StartupHelpers.StartupTasks.ConnectSite(Nothing, accessSite.Server & CStr(GetStringById(210402)), _comodFiles.Paths(accessSite.Server & CStr(GetStringById(210402)), accessSite.Username), accessSite.Username, accessSite.InstallCode, False)
+                StartupHelpers.StartupTasks.ConnectToSite(Nothing, accessSite.Server & CStr(GetStringById(210402)), _comodFiles.Paths(accessSite.Server & CStr(GetStringById(210402)), accessSite.Username), accessSite.Username, accessSite.InstallCode, False)
                 App.RosterHelpers.CurrentUsername = accessSite.Username
                 App.RosterHelpers.DefaultSiteName = accessSite.Name
                 accountName = accessSite.Username

@@ -480,6 +480,13 @@ Partial Module RosterHelpers
             Suffix = sSuffix
         End Sub
 
+        Friend Shared Function GetStringResource(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function TrimString(ByVal text As Object) As Object
+            Return Global.WelroDex.frmSMSSend.TrimString(text)
+        End Function
     End Class
 
 End Module

@@ -7,6 +7,30 @@ Partial Friend Class PrintOptionsForm
 
     End Sub
 
+    ''' <summary>
+    ''' The print options of the new look: the base form's options for this print job, with the
+    ''' new-look controls put in place of the plain ones.
+    ''' </summary>
+    Public Sub New(ByVal _title As String, ByVal _filename As String, ByVal _filter As String, ByVal _data As WelroDex.clPrintData,
+                   ByVal _AwardObj As ObsaTo.Core.CustomisedAward,
+                   Optional ByVal _allowchangeorientation As Boolean = False,
+                   Optional ByVal _allowchangefromtime As Boolean = False,
+                   Optional ByVal _dateperiod As String = "",
+                   Optional ByVal _data2 As WelroDex.clPrintData = Nothing, Optional ByVal _data3 As WelroDex.clPrintData = Nothing,
+                   Optional ByVal _minimised As Boolean = False,
+                   Optional ByVal _headertitle As String = "",
+                   Optional ByVal _envelopes As Boolean = False,
+                   Optional ByVal _namebar As Boolean = False,
+                   Optional ByVal _printAwardBands As Boolean = False,
+                   Optional ByVal _data4 As WelroDex.clPrintData = Nothing,
+                   Optional ByVal _logo As String = "",
+                   Optional ByVal _soloShifts As Boolean = False)
+        MyBase.New(_title, _filename, _filter, _data, _AwardObj, _allowchangeorientation, _allowchangefromtime, _dateperiod,
+                   _data2, _data3, _minimised, _headertitle, _envelopes, _namebar, _printAwardBands, _data4, _logo, _soloShifts)
+        InitializeComponent()
+        SwapInNewControls()
+    End Sub
+
 
     Public Sub SwapInNewControls()
         AppSettings.ControlHelpers.ReplaceControl(pnlColors, nlPnlColors)

@@ -329,5 +329,24 @@ Partial Class PrintOptionsForm
         Me.ResumeLayout(False)
     End Sub
 
+    Friend Shared Function LookupPrintValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetPrintHourlyRadio(ByVal target As Object) As Object
+        Return DirectCast(target, PrintOptionsForm).radPrintHourlyBreakdown
+    End Function
+
+    Friend Shared Function GetPrintNamesCheck(ByVal target As Object) As Object
+        Return DirectCast(target, PrintOptionsForm).chkPrintNames
+    End Function
+
+    Friend Shared Function GetPrintShiftsRadio(ByVal target As Object) As Object
+        Return DirectCast(target, PrintOptionsForm).radPrintShifts
+    End Function
+
+    Friend Shared Function GetStandardRadio(ByVal target As Object) As Object
+        Return DirectCast(target, PrintOptionsForm).radStandard
+    End Function
 End Class
 End Namespace

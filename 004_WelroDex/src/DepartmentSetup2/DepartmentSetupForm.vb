@@ -251,7 +251,7 @@ Friend Partial Class DepartmentSetupForm
 
     Private Sub HasClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
-        StartupHelpers.StartupTasks.Deactivate_Window(Me, False, False)
+        StartupHelpers.StartupTasks.ShowNoMainSite(Me, False, False)
 
     End Sub
 

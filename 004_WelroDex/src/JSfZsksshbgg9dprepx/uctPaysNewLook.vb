@@ -104,5 +104,17 @@ Partial Class uctPaysNewLook
          mbCostsShowing = False
       End If
     End Sub
+
+    Friend Shared Function CheckAllDepartmentsAccessible(ByVal access As Object) As Boolean
+        Return Global.CompilerShims.RosterHelpers.CheckAllDepartmentsAccessible(access)
+    End Function
+
+    Friend Shared Function GetIsSystemEngineer(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function GetRosterByStaffCheck(ByVal target As Object) As Object
+        Return DirectCast(target, uctPaysNewLook).chkRosterByStaffMember
+    End Function
 End Class
 End Namespace

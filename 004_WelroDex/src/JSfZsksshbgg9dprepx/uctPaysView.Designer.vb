@@ -1,10 +1,15 @@
 Namespace JSfZsksshbgg9dprepx
-Partial Friend Class uctPaysView
+Partial Friend Class uctPaysNewLook
     Inherits WelroDex.uctPays
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent2()
+    End Sub
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent2()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(uctPaysView))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(uctPaysNewLook))
         Me.pnlMain = New System.Windows.Forms.Panel()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.scrDays = New ClientControls.ButtonListPanel()
@@ -340,5 +345,12 @@ Partial Friend Class uctPaysView
 
     End Sub
 
+    Friend Shared Sub SetComboInvertBorder(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmLorvoNoConfig.SetComboInvertBorder(target, value)
+    End Sub
+
+    Friend Shared Sub SetComboStyle(ByVal a As Object, ByVal value As WelroDex.NewCombo.NewComboStyle)
+        Global.WelroDex.frmNewLookSettingsLeave.SetComboStyle(a, value)
+    End Sub
 End Class
 End Namespace

@@ -5,14 +5,16 @@ Imports C1.Win.C1Report
 Imports JSfZsksshbgg9dprepx
 
 Namespace JSfZsksshbgg9dprepx
-Partial Friend Class uctPays_Grid
+Partial Friend Class uctPaysNewLook
     Inherits WelroDex.uctPays
 
+#If False Then ' repeats the fields of uctPaysNewLook in uctPaysNewLook.vb
     Friend WithEvents pnlMain As System.Windows.Forms.Panel
     Friend WithEvents pnlTop As System.Windows.Forms.Panel
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Public WithEvents cboDepartments As WelroDex.NewCombo
     Friend WithEvents cboSort As WelroDex.NewCombo
+#End If
 
     Public Sub ApplyRosterSort(ByVal eSort As enmRosterSort)
         

@@ -80,10 +80,10 @@ Namespace UserSettingsStorage
 
             Read = False
 
-            If Not _comodFiles.Loc Is Nothing Then
+            If Not _comodFiles.AppCredentials Is Nothing Then
                 ' A different signed-in user gets empty settings rather than the licensed user's
                 ' file. Read stays False, so callers see this as a failed read.
-                If Not Cloud.Session.modSession.Username = _comodFiles.Loc.Username Then
+                If Not Cloud.Session.modSession.Username = _comodFiles.AppCredentials.Username Then
                     outUserSettings = New ObsaTo.Core.UserSettings
                     Exit Function
                 End If
@@ -97,8 +97,8 @@ Namespace UserSettingsStorage
             ' Writing happens only when the licensed user is signed in. Any other case, including
             ' no licence loaded, returns True without writing, so callers cannot tell a skipped
             ' save from a saved one.
-            If Not _comodFiles.Loc Is Nothing Then
-                If Cloud.Session.modSession.Username = _comodFiles.Loc.Username Then
+            If Not _comodFiles.AppCredentials Is Nothing Then
+                If Cloud.Session.modSession.Username = _comodFiles.AppCredentials.Username Then
                     Write = _comodMain.WriteAPIObject(False, Form, Folder, StringTable.StringTable.GetMessageText(5570), UserSettings, True, False, "", False)
                     Exit Function
                 End If
@@ -131,9 +131,9 @@ Namespace StaffListStorage
 
             Read = False
 
-            If Not _comodFiles.Loc Is Nothing Then
+            If Not _comodFiles.AppCredentials Is Nothing Then
                 ' A different signed-in user gets an empty staff list, and Read stays False.
-                If Not Cloud.Session.modSession.Username = _comodFiles.Loc.Username Then
+                If Not Cloud.Session.modSession.Username = _comodFiles.AppCredentials.Username Then
                     outStaff = New ObsaTo.Core.StaffList
                     Exit Function
                 End If
@@ -145,8 +145,8 @@ Namespace StaffListStorage
 
         Function Write(ByVal Form As Form, ByVal Staff As ObsaTo.Core.StaffList) As Boolean
 
-            If Not _comodFiles.Loc Is Nothing Then
-                If Cloud.Session.modSession.Username = _comodFiles.Loc.Username Then
+            If Not _comodFiles.AppCredentials Is Nothing Then
+                If Cloud.Session.modSession.Username = _comodFiles.AppCredentials.Username Then
                     Write = _comodMain.WriteAPIObject(False, Form, Folder, StringTable.StringTable.GetMessageText(5624), Staff, True, False, "", False)
                     Exit Function
                 End If

@@ -3,6 +3,15 @@ Imports WelroDex.NewLook.Colours
 Namespace LoginDialogs
 Class LoginForm
 
+    ''' <summary>
+    ''' The new-look login: the login's settings as the plain form takes them, with this form's
+    ''' own controls.
+    ''' </summary>
+    Public Sub New(ByVal pbDoLogin As Boolean, ByVal pbAllowSiteSwitch As Boolean, ByVal pbRememberLogin As Boolean)
+        MyBase.New(pbDoLogin, pbAllowSiteSwitch, pbRememberLogin)
+        InitializeComponent()
+    End Sub
+
     Private Sub LoginForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Toggling TopMost on then off raises the dialog above other windows once, without pinning
         ' it on top afterwards.

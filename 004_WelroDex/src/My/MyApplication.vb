@@ -45,11 +45,11 @@ Partial Friend Class MyApplication
         ' at startup is put back, but only when both key and secret are set.
         If My.Application.CommandLineArgs.Count > 1 Then
             _comodSerialise.ReadLocationSettings()
-            If _comodFiles.Loc.APIKey <> "" AndAlso _comodFiles.Loc.APISecret <> "" Then
-                _comodFiles.Loc.APIKey = ""
-                _comodFiles.Loc.APISecret = ""
-                _comodFiles.Loc.APILocId = 0
-                _comodFiles.Loc.Username = _comodMain.sDebugMainSiteName
+            If _comodFiles.AppCredentials.APIKey <> "" AndAlso _comodFiles.AppCredentials.APISecret <> "" Then
+                _comodFiles.AppCredentials.APIKey = ""
+                _comodFiles.AppCredentials.APISecret = ""
+                _comodFiles.AppCredentials.APILocId = 0
+                _comodFiles.AppCredentials.Username = _comodMain.sDebugMainSiteName
                 _comodSerialise.WriteLocationSettings()
             End If
         End If
@@ -91,7 +91,7 @@ Partial Friend Class MyApplication
             _comodMain.GetNewLookSetting()
         End If
 
-        _comodMain.sDebugMainSiteName = _comodFiles.Loc.Username
+        _comodMain.sDebugMainSiteName = _comodFiles.AppCredentials.Username
         ' Machine setup is skipped when exactly five command-line arguments are given.
         If My.Application.CommandLineArgs.Count <> 5 Then
             If Not CheckMachineSetup() Then Exit Sub
@@ -231,18 +231,18 @@ Partial Friend Class MyApplication
         _comodSerialise.ReadLocationSettings()
         ' Holding Ctrl+Shift at launch forces the setup dialog. It also opens when no API key is
         ' stored.
-        If (My.Computer.Keyboard.CtrlKeyDown AndAlso My.Computer.Keyboard.ShiftKeyDown) OrElse _comodFiles.Loc.APIKey = "" Then
+        If (My.Computer.Keyboard.CtrlKeyDown AndAlso My.Computer.Keyboard.ShiftKeyDown) OrElse _comodFiles.AppCredentials.APIKey = "" Then
             frm = New frmSetupMachine()
             If ControlHelpers.CaptureInProgress Then
-                frm = New frmNewLookSetupMachine(_comodFiles.Loc)
+                frm = New frmNewLookSetupMachine(_comodFiles.AppCredentials)
             Else
-                frm = New frmSetupMachine(_comodFiles.Loc)
+                frm = New frmSetupMachine(_comodFiles.AppCredentials)
             End If
             frm.ShowDialog()
             If frm.Cancelled Then
                 Return False
             End If
-            _comodFiles.Loc = _comodMain.Clone(Of clLocation)(frm.retLoc)
+            _comodFiles.AppCredentials = _comodMain.Clone(Of clLocation)(frm.retLoc)
             _comodSerialise.WriteLocationSettings()
         End If
         Return True

@@ -44,7 +44,7 @@ Friend Class PayrollExportForm
         ' Title is only the payroll system's name. Formats not listed, such as SYMPAC or
         ' E_PAYROLL_CSV, fall back to "Exporting", the same text the designer sets.
         Select Case PayrollFormat
-            Case enmPayrollFormat.MICROPAY, enmPayrollFormat.MICROPAY_MERIDIAN, enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES
+            Case enmPayrollFormat.MICROPAY_DALSALIO, enmPayrollFormat.MICROPAY_MERIDIAN, enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES
                 Text = StringTable.StringTable.GetMessageText(627340)
             Case enmPayrollFormat.MYOB, enmPayrollFormat.MYOB_CLOUD, enmPayrollFormat.MYOB_ADVANCED_API, enmPayrollFormat.MYOB_WEB_AUTH_ONCE
                 Text = "MYOB"

@@ -218,5 +218,8 @@ Partial Friend Class AccrualMappingForm
 
     End Sub
 
+    Friend Shared Function GetResourceText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

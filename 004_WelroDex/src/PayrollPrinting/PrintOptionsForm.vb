@@ -638,5 +638,40 @@ Partial Friend Class PrintOptionsForm
 
     End Sub
 
+    Friend Shared Function GetLocalizedText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetTransparentColor() As Color
+        Return Global.WelroDex.frmLorvoNoConfig.GetTransparentColor()
+    End Function
+
+    Friend Shared Function GetWhiteColor() As Color
+        Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
+    End Function
+
+    Friend Shared Sub SetTitleBarHighlightColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarHighlightColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarIcon(ByVal target As Object, ByVal value As Object)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarIcon(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarIconStyle(ByVal target As Object, ByVal value As WelroDex.NewTitleBar.ICON_STYLE)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarIconStyle(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarResizable(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarResizable(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarRoundedCorners(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarRoundedCorners(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarText(ByVal target As Object, ByVal value As Object)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarText(target, value)
+    End Sub
 End Class
 End Namespace

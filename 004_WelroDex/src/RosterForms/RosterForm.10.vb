@@ -55,7 +55,7 @@ Partial Friend Class RosterForm
             If sDefaultSite <> _comodFiles.Access.MainSiteName Then
                 ' Only the first successful switch receives the form; every later switch passes
                 ' Nothing.
-                If StartupHelpers.StartupTasks.SwitchToSite(If(bSwitched, Nothing, Me), sServer & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(sServer & StringTable.StringTable.GetMessageText(210402), sUsername), sUsername, sInstallCode, False) Then
+                If StartupHelpers.StartupTasks.ConnectToSite(If(bSwitched, Nothing, Me), sServer & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(sServer & StringTable.StringTable.GetMessageText(210402), sUsername), sUsername, sInstallCode, False) Then
                     bSwitched = True
                     ' Settings are re-read after each switch so the bureau check and the
                     ' fortnightly flag reflect that site.
@@ -70,7 +70,7 @@ Partial Friend Class RosterForm
             For iIndex As Integer = 0 To _comodFiles.Access.Sites.Count - 1
                 If sDefaultSite <> _comodFiles.Access.Sites(iIndex).Name Then
                     oSite = _comodFiles.Access.Sites(iIndex)
-                    If StartupHelpers.StartupTasks.SwitchToSite(If(bSwitched, Nothing, Me), oSite.Server & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(oSite.Server & StringTable.StringTable.GetMessageText(210402), oSite.Username), oSite.Username, oSite.InstallCode, False) Then
+                    If StartupHelpers.StartupTasks.ConnectToSite(If(bSwitched, Nothing, Me), oSite.Server & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(oSite.Server & StringTable.StringTable.GetMessageText(210402), oSite.Username), oSite.Username, oSite.InstallCode, False) Then
                         bSwitched = True
                         If _comodSerialise.ReadGarviDexSettings(True, Nothing, _comodFiles.GarviDex, False, modSession.enumStatus.OK, False) Then
                             If Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
@@ -136,7 +136,7 @@ Partial Friend Class RosterForm
         End If
 
         Select Case eType
-            Case modEnums.enumRosterType.ROSTER, modEnums.enumRosterType.TEMPLATE
+            Case modEnums.enumRosterType.NORMAL_ROSTER, modEnums.enumRosterType.TEMPLATE
                 ' Weekday counted from Monday gives 1 to 7, so minus 1 gives 0 for Monday through
                 ' 6 for Sunday. The date only moves forward, up to six days. For example, with
                 ' index 2 (Wednesday) a Friday advances five days to the next Wednesday. The loop

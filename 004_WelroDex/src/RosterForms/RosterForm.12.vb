@@ -6,7 +6,7 @@ Imports WelroDex.frmSelectSite
 Imports WelroDex.Cloud.Session
 Imports App
 Imports AppSettings
-Imports Roster.Comparison
+Imports RosterComparisons
 Imports MessageDialogs
 Imports Helpers2
 

@@ -187,7 +187,7 @@ Partial Friend Class RosterForm
             strOriginalSite = _comodFiles.Access.Sites(frm.retIndex).Name
         Else
             SaveWindowPlacement()
-            StartupHelpers.StartupTasks.InitialiseSession(Me, False, True)
+            StartupHelpers.StartupTasks.ShowNoMainSite(Me, False, True)
             App.RosterHelpers.LoadSite(Me, False, New clAccess.Site(), CStr(GetOriginalUsername()), False)
             strOriginalSite = _comodFiles.Access.MainSiteName
         End If
@@ -226,11 +226,14 @@ Partial Friend Class RosterForm
         UploadLocalOptions(Me)
     End Sub
 
+    ' Repeats ReloadRoster of RosterForm.13.vb (line 130), the copy that is built.
+#If False Then
     Public Sub ReloadRoster()
         ' The flag passed to DeleteRosterFile is True unless the roster is read-only.
         DeleteRosterFile(Not App.RosterHelpers.IsReadOnly)
         _isLoading = True
     End Sub
+#End If
 
     Public Sub OnBudgetChanged() Handles ctlBudget.Changed
         DeleteRosterFile(Not App.RosterHelpers.IsReadOnly)

@@ -17,7 +17,7 @@ Namespace RosterForms
         Private Sub RefreshRosterReferences(ByVal refreshAdjacentDays As Boolean)
             ' Adjacent days are refreshed only for a fixed roster whose business hours span at
             ' least 24 hours; in every other case the caller's request is overridden to False.
-            If RosterHelpers.RosterType <> modEnums.enumRosterType.FIXED_ROSTER OrElse Not _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
+            If RosterHelpers.RosterType <> modEnums.enumRosterType.NORMAL_ROSTER OrElse Not _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
                 refreshAdjacentDays = False
             End If
 
@@ -164,7 +164,7 @@ Namespace RosterForms
 
             ' A fixed roster takes the pay group in force at the roster date; other roster types
             ' take the current group.
-            If RosterHelpers.RosterType = modEnums.enumRosterType.FIXED_ROSTER Then
+            If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 g = _comodFiles.Groups.GetPayGroupAt(RosterHelpers.RosterDate)
             Else
                 g = _comodFiles.Groups.Current

@@ -87,7 +87,7 @@ Partial Friend Class RosterForm
         If App.RosterHelpers.RosterType = modEnums.enumRosterType.TEMPLATE Then
             SetButtonText(btnDelete, LoadResourceString(777490))
             SetControlVisible(btnDelete, True)
-        ElseIf App.RosterHelpers.RosterType = modEnums.enumRosterType.ROSTER Then
+        ElseIf App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
             SetButtonText(btnDelete, LoadResourceString(776508))
             SetControlVisible(btnDelete, True)
         Else
@@ -222,7 +222,7 @@ Partial Friend Class RosterForm
 
         If App.RosterHelpers.RosterType = modEnums.enumRosterType.TEMPLATE Then
             SetButtonText(btnDelete, StringTable.GetMessageText(777490))
-        ElseIf App.RosterHelpers.RosterType = modEnums.enumRosterType.ROSTER Then
+        ElseIf App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
             SetButtonText(btnDelete, LoadResourceString(776508))
         Else
             SetButtonText(btnDelete, StringTable.GetMessageText(776508))

@@ -77,5 +77,249 @@ Partial Friend Class RosterForm
     ''' form reachable while it is set.
     ''' </summary>
     Private Shared _defaultInstance As RosterForm
+
+    Friend Shared Function LoadResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Shared Function ConcatObjects(ByVal a As Object, ByVal b As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.ConcatObjects(a, b)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function ConvertToString(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.ConvertToString(a)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetControlHeight(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlHeight(control)
+    End Function
+
+    Friend Shared Function GetControlWidth(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlWidth(control)
+    End Function
+
+    Friend Shared Function GetDepartmentCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetDepartmentCount(a)
+    End Function
+
+    Friend Shared Function GetGroupsAt(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGroupsAt(groups, PeriodStartDate)
+    End Function
+
+    Friend Shared Function GetKeyCode(ByVal target As Object) As Keys
+        Return Global.WelroDex.frmSMSSend.GetKeyCode(target)
+    End Function
+
+    Friend Shared Function GetLoggedInUserIndex(ByVal access As Object) As Integer
+        Return Global.CompilerShims.RosterHelpers.GetLoggedInUserIndex(access)
+    End Function
+
+    Friend Shared Function GetOriginalUsername() As Object
+        Return Global.App.RosterHelpers.GetOriginalUsername()
+    End Function
+
+    Friend Shared Function GetRosterStartDate(ByVal rosterItem As Object) As Date
+        Return Global.CompilerShims.RosterHelpers.GetRosterStartDate(rosterItem)
+    End Function
+
+    Friend Shared Function GetSessionHost() As Object
+        Return Global.WelroDex._comodMain.GetSessionHost()
+    End Function
+
+    Friend Shared Function GetStringListCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetStringListCount(target)
+    End Function
+
+    Friend Shared Function GetWeekdayNumber(ByVal a As Date, ByVal b As FirstDayOfWeek) As Integer
+        Return Global.WelroDex.frmNewLookSettingsRoster.GetWeekdayNumber(a, b)
+    End Function
+
+    Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function IsDebuggerAttached() As Boolean
+        Return Global.WelroDex.frmNewLookSettingsRoster.IsDebuggerAttached()
+    End Function
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Function ReplaceText(ByVal text As Object, ByVal oldValue As Object, ByVal newValue As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ReplaceText(text, oldValue, newValue)
+    End Function
+
+    Friend Shared Sub SetButtonText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
+    End Sub
+
+    Friend Shared Sub SetCheckBoxChecked(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetCheckBoxChecked(target, value)
+    End Sub
+
+    Friend Shared Sub SetComboSelectedIndex(ByVal comboBox As Object, ByVal index As Integer)
+        Global.Availability.Dialogs.AvailabilityForm.SetComboSelectedIndex(comboBox, index)
+    End Sub
+
+    Friend Shared Sub SetComboSelectedItem(ByVal target As Object, ByVal item As Object)
+        Global.WelroDex.frmSMSSend.SetComboSelectedItem(target, item)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlTop(ByVal control As Object, ByVal top As Integer)
+        Global.WelroDex.Xero.modXero.SetControlTop(control, top)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal messageText As Object, ByVal caption As Object, ByVal buttons As MessageBoxButtons) As DialogResult
+        Return Global.WelroDex.uctSales.ShowMessageBox(owner, messageText, caption, buttons)
+    End Function
+
+    Friend Shared Sub CloseForm2(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function GetBudgetRadio(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).radBudget
+    End Function
+
+    Friend Shared Function GetButtonText(ByVal target As Object) As Object
+        Return DirectCast(target, ButtonBase).Text
+    End Function
+
+    Friend Shared Function GetChecklistItems(ByVal target As Object) As Object
+        Return DirectCast(target, ComboBox).Items
+    End Function
+
+    Friend Shared Function GetControlLeft(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Left
+    End Function
+
+    Friend Shared Function GetControlParent(ByVal target As Object) As Object
+        Return DirectCast(target, Control).Parent
+    End Function
+
+    Friend Shared Function GetControlTop(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Top
+    End Function
+
+    Friend Shared Function GetCoverageButton(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).btnCoverage
+    End Function
+
+    Friend Shared Function GetDepartmentPanel(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).pnlDepartment
+    End Function
+
+    Friend Shared Function GetDeptLabel(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).lblDept
+    End Function
+
+    Friend Shared Function GetKeyModifiers(ByVal target As Object) As Keys
+        Return DirectCast(target, KeyEventArgs).Modifiers
+    End Function
+
+    Friend Shared Function GetPaysControl(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).ctlPays
+    End Function
+
+    Friend Shared Function GetPaysRadio(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).radPays
+    End Function
+
+    Friend Shared Function GetRedoButton(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).btnRedo
+    End Function
+
+    Friend Shared Function GetRosterApiControl(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).ctlRosterAPIv2_0
+    End Function
+
+    Friend Shared Function GetRosterByEmployeeCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).chkRosterByEmployee
+    End Function
+
+    Friend Shared Function GetRosterDatePanel(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).pnlRosterDate
+    End Function
+
+    Friend Shared Function GetSaveButton(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).btnSave
+    End Function
+
+    Friend Shared Function GetSortComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).cboSort
+    End Function
+
+    Friend Shared Function GetUndoButton(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForm).btnUndo
+    End Function
+
+    Friend Shared Function IsControlEnabled(ByVal target As Object) As Boolean
+        Return DirectCast(target, Control).Enabled
+    End Function
+
+    Friend Shared Function IsControlVisible(ByVal target As Object) As Boolean
+        Return DirectCast(target, Control).Visible
+    End Function
+
+    Friend Shared Function IsSystemEngineer(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Sub SetButtonEnabled(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Control).Enabled = value
+    End Sub
+
+    Friend Shared Sub SetControlLeft(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, Control).Left = value
+    End Sub
+
+    Friend Shared Sub SetControlText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Label).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetFormTopMost(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Form).TopMost = value
+    End Sub
+
+    Friend Shared Sub SetMouseHandled(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, HandledMouseEventArgs).Handled = value
+    End Sub
+
+    Friend Shared Sub SetPanelVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Control).Visible = value
+    End Sub
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetCheckedItems(ByVal target As Object) As Object
+        Return DirectCast(target, uctComboboxChecklist).CheckedItems
+    End Function
 End Class
 End Namespace

@@ -59,7 +59,7 @@ Partial Friend Class RosterEditor
             ROSTER_TO_CHECK = CType(GetPublishedRosterSnapshot(WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, False), Core.Roster)
             ' The prompt appears only when the open roster differs from the published snapshot
             ' within the departments this user can access.
-            If CInt(App.RosterHelpers.RosterType) = 0 AndAlso Published(ROSTER_TO_CHECK) AndAlso Global.Roster.Comparison.RosterComparison.HasDifferencesV2_1(ROSTER, ROSTER_TO_CHECK, _comodFiles.Access.AccessibleDepartments()) Then
+            If CInt(App.RosterHelpers.RosterType) = 0 AndAlso Published(ROSTER_TO_CHECK) AndAlso Global.RosterComparisons.RosterComparison.HasDifferencesV2_1(ROSTER, ROSTER_TO_CHECK, _comodFiles.Access.AccessibleDepartments()) Then
                 If IsRepublishOptional(WelroDex.Cloud.Session.modSession.Username) Then
                     sMessage = "You are publishing a roster that you currently have open" & vbNewLine
                     sMessage &= "Would you like to save and unlock the roster you currently have open?" & vbNewLine & vbNewLine & _

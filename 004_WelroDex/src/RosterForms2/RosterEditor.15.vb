@@ -53,13 +53,13 @@ Partial Friend Class RosterEditor
         If bSplitDepartments Then
             sMsg = CStr(GetObjectByIndex(779716) & IIf(GarviDex.FortnightlyRoster, GetObjectByIndex(125882), StringTable.StringTable.GetMessageText(125904)) & StringTable.StringTable.GetMessageText(237334) & Format(App.RosterHelpers.RosterDate, StringTable.StringTable.GetMessageText(22826)))
 
-            If App.RosterHelpers.RosterType <> WelroDex.modEnums.enumRosterType.Roster Then
+            If App.RosterHelpers.RosterType <> WelroDex.modEnums.enumRosterType.NORMAL_ROSTER Then
                 sMsg = CStr(GetObjectByIndex(779904) & App.RosterHelpers.DepartmentFilter & GetObjectByIndex(780096))
             End If
         Else
             sMsg = CStr(GetObjectByIndex(780142)) & CStr(If(GarviDex.FortnightlyRoster, GetObjectByIndex(125882), StringTable.StringTable.GetMessageText(125904))) & CStr(GetObjectByIndex(237334)) & Format(App.RosterHelpers.RosterDate, CStr(GetObjectByIndex(22826)))
 
-            If App.RosterHelpers.RosterType <> WelroDex.modEnums.enumRosterType.Roster Then
+            If App.RosterHelpers.RosterType <> WelroDex.modEnums.enumRosterType.NORMAL_ROSTER Then
                 sMsg = StringTable.StringTable.GetMessageText(780320) & App.RosterHelpers.DepartmentFilter & CStr(GetObjectByIndex(780096))
             End If
         End If
@@ -72,7 +72,7 @@ Partial Friend Class RosterEditor
         If bSplitDepartments Then
             ExtDeleteSplitsForDepartment(msNewDepartmentFilter)
         Else
-            If App.RosterHelpers.RosterType = WelroDex.modEnums.enumRosterType.Roster Then
+            If App.RosterHelpers.RosterType = WelroDex.modEnums.enumRosterType.NORMAL_ROSTER Then
                 sFileMask = CStr(Format(App.RosterHelpers.RosterDate, CStr(GetObjectByIndex(12760))) & GetObjectByIndex(779704))
                 ' Failures when deleting local files are ignored, so the stored roster or template
                 ' is still deleted.
@@ -89,7 +89,7 @@ Partial Friend Class RosterEditor
             End If
 
             Using waitOverlay As New AppSettings.ControlHelpers.WaitingOverlay(Me.ParentForm)
-                If App.RosterHelpers.RosterType = WelroDex.modEnums.enumRosterType.Roster Then
+                If App.RosterHelpers.RosterType = WelroDex.modEnums.enumRosterType.NORMAL_ROSTER Then
                     If WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.Published(CurrentRoster) Then
                         DeletePublishedRosterSnapshot(WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate)
 

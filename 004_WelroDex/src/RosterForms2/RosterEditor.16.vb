@@ -44,7 +44,7 @@ Namespace RosterForms2
                             ' Differences are worked out only when the current roster is already
                             ' published and is a normal roster. Otherwise the email form gets
                             ' Nothing.
-                            differences = Global.Roster.Comparison.RosterComparison.GetRosterDifferencesV2_1(ogpublished_roster, CurrentRoster, _comodFiles.Access.AccessibleDepartments())
+                            differences = Global.RosterComparisons.RosterComparison.GetRosterDifferencesV2_1(ogpublished_roster, CurrentRoster, _comodFiles.Access.AccessibleDepartments())
                             ' No differences means a republish would change nothing. The user is
                             ' asked to confirm, and No stops before anything is marked or saved.
                             If differences.Count = 0 Then
@@ -152,7 +152,7 @@ Namespace RosterForms2
                         ' Compared against the snapshot from before publishing, so the push goes
                         ' only to the staff whose entries changed. The keys of the differences
                         ' list are used as that staff list.
-                        Dim differences As SortedList(Of String, String) = Global.Roster.Comparison.RosterComparison.GetRosterDifferencesV2_1(ogpublished_roster, Published_Roster, _comodFiles.Access.AccessibleDepartments())
+                        Dim differences As SortedList(Of String, String) = Global.RosterComparisons.RosterComparison.GetRosterDifferencesV2_1(ogpublished_roster, Published_Roster, _comodFiles.Access.AccessibleDepartments())
                         App.RosterHelpers.PublishRosterChanges(originalRoster, Published_Roster, selectedDepts)
                         modRosterPublishing.SetPublishedRoster(Cloud.Session.modSession.Username, Published_Roster, selectedDepts, Me.ParentForm)
                         If differences.Count > 0 Then

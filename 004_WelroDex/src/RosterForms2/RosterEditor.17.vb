@@ -3,7 +3,7 @@ Imports ObsaTo
 Imports WelroDex
 Imports App
 Imports MessageDialogs
-Imports Roster.Comparison
+Imports RosterComparisons
 
 Namespace RosterForms2
 Partial Friend Class RosterEditor

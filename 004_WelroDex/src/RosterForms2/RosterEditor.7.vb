@@ -197,7 +197,7 @@ Partial Friend Class RosterEditor
         modAPIRosterv2_0.KillZeroLengthAndNegativeSplitsAndShiftsAddedForBudget(CurrentRoster)
 
         ' Overlap trimming applies only to normal rosters whose business hours cover the full day.
-        If App.RosterHelpers.RosterType = modEnums.enumRosterType.Normal AndAlso HasFullDayBusinessHours(_comodFiles.GarviDex) Then
+        If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER AndAlso HasFullDayBusinessHours(_comodFiles.GarviDex) Then
             firstDay = New Roster.Day
             lastDay = New Roster.Day
             RosterSerialisation.RosterBridge.GetAdjacentRosterDays(Me.ParentForm, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), Nothing, Nothing, Nothing, Nothing, firstDay, lastDay, True)
@@ -206,7 +206,7 @@ Partial Friend Class RosterEditor
             ' shifts in the previous period and in the next period are subtracted.
             For shiftIndex As Integer = 0 To CurrentRoster.Days(CurrentRoster.StartDate).Shifts.Count - 1
                 shift = CurrentRoster.Days(CurrentRoster.StartDate).Shifts(shiftIndex)
-                If shift.StaffCode <> "" AndAlso App.RosterHelpers.RosterType = modEnums.enumRosterType.Normal AndAlso HasFullDayBusinessHours(_comodFiles.GarviDex) Then
+                If shift.StaffCode <> "" AndAlso App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER AndAlso HasFullDayBusinessHours(_comodFiles.GarviDex) Then
                     prevShift = GetPrevDayInfo(shift.StaffCode, 0)
                     App.RosterHelpers.SubtractListSplits(shift.Splits, prevShift.Splits)
                     nextShift = GetNextDayInfo(shift.StaffCode, If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))

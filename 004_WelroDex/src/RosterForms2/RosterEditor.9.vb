@@ -24,7 +24,7 @@ Partial Friend Class RosterEditor
         End If
 
         Select Case rt
-            Case modEnums.enumRosterType.TEMPLATE, modEnums.enumRosterType.SNAPSHOT
+            Case modEnums.enumRosterType.TEMPLATE, modEnums.enumRosterType.ROTATING_ROSTER
                 ' Weekday with vbMonday gives Monday = 1, so subtracting 1 matches a 0-based index
                 ' where 0 is Monday. For example, a Wednesday (2) with index 0 advances 5 days to
                 ' the next Monday. The loop only moves forward, never back.
@@ -144,7 +144,7 @@ Partial Friend Class RosterEditor
             If sDefaultSite <> _comodFiles.Access.MainSiteName Then
                 ' Only the first login attempt gets the form as its owner. After one success,
                 ' Nothing is passed.
-                If StartupHelpers.StartupTasks.InitialiseCloudSession(If(bLoggedIn, Nothing, Me.FindForm),
+                If StartupHelpers.StartupTasks.ConnectToSite(If(bLoggedIn, Nothing, Me.FindForm),
                         sServer & StringTable.StringTable.GetMessageText(210402),
                         CStr(GetPathValue(_comodFiles.Paths, sServer & StringTable.StringTable.GetMessageText(210402), sUsername)),
                         sUsername,
@@ -167,7 +167,7 @@ Partial Friend Class RosterEditor
                 If sDefaultSite <> _comodFiles.Access.Sites(iSite).Name Then
                     xSite = _comodFiles.Access.Sites(iSite)
 
-                    If StartupHelpers.StartupTasks.InitialiseCloudSession(If(bLoggedIn, Nothing, Me.FindForm),
+                    If StartupHelpers.StartupTasks.ConnectToSite(If(bLoggedIn, Nothing, Me.FindForm),
                             xSite.Server & StringTable.StringTable.GetMessageText(210402),
                             CStr(GetPathValue(_comodFiles.Paths, xSite.Server & StringTable.StringTable.GetMessageText(210402), xSite.Username)),
                             xSite.Username,

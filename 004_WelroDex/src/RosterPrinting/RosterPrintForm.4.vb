@@ -68,6 +68,8 @@ Partial Friend Class RosterPrintForm
         _previewDialog = New GoodPrintPreviewDialog()
     End Sub
 
+    ' Repeats OnPrintClick of RosterPrintForm.3.vb (line 239), the copy that is built.
+#If False Then
     Private Sub OnPrintClick(sender As Object, e As EventArgs)
         If ParentForm Is Nothing Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(783854), MsgBoxStyle.OkOnly, Nothing)
@@ -87,6 +89,7 @@ Partial Friend Class RosterPrintForm
             IsDirty = False
         End If
     End Sub
+#End If
 
     Public Function FindControlRecursive(ByVal pctl As Object) As Control
         Dim ch As Control

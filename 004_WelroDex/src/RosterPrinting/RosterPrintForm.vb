@@ -94,5 +94,36 @@ Partial Friend Class RosterPrintForm
         End Try
     End Sub
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
+
+    Friend Shared Function GetCommandsGroup(ByVal target As Object) As Object
+        Return DirectCast(target, uctRosterAPIv2_0).grpCommands
+    End Function
+
+    Friend Shared Function GetCostLabel(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForms2.RosterEditor).nlbCost
+    End Function
+
+    Friend Shared Function GetLabelText(ByVal target As Object) As Object
+        Return DirectCast(target, Label).Text
+    End Function
+
+    Friend Shared Function GetPrintColoursCheck(ByVal target As Object) As Object
+        Return DirectCast(target, RosterPrintForm).PrintColoursCheck
+    End Function
+
+    Friend Shared Function GetRosterPanel(ByVal target As Object) As Object
+        Return DirectCast(target, RosterForms2.RosterEditor).pnlRoster
+    End Function
+
+    Friend Shared Function GetSelectedIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex
+    End Function
 End Class
 End Namespace

@@ -11,7 +11,7 @@ Partial Friend Module RosterPrintHelper
     Friend Function GetListViewColumns(a) As Object
         Return CType(a, ListView).Columns
     End Function
-    Friend Function GetSubItemAt(a, b As Integer) As Object
+    Friend Function GetSubItemAt(a As Object, b As Integer) As Object
         ' Index 0 is the item's own text, so the first real sub-item is at index 1.
         Return CType(a, ListViewItem.ListViewSubItemCollection).Item(b)
     End Function
@@ -21,7 +21,7 @@ Partial Friend Module RosterPrintHelper
     Friend Function GetSubItemTag(a) As Object
         Return CType(a, System.Windows.Forms.ListViewItem.ListViewSubItem).Tag
     End Function
-    Friend Function IsPermissionAllowed(a, Action As WelroDex.enumUserPerm) As Boolean
+    Friend Function IsPermissionAllowed(a As Object, Action As WelroDex.enumUserPerm) As Boolean
         Return CType(a, clAccess).Allowed(Action)
     End Function
     Friend Function AddValues(a, b) As Object
@@ -37,13 +37,13 @@ Partial Friend Module RosterPrintHelper
         ' InvalidCastException.
         Return CType(a, ListViewItem.ListViewSubItemCollection).Add(DirectCast(b, String))
     End Function
-    Friend Sub SetSubItemBackColor(a, b As Color)
+    Friend Sub SetSubItemBackColor(a As Object, b As Color)
         CType(a, ListViewItem.ListViewSubItem).BackColor = b
     End Sub
     Friend Function GetWhiteColor() As Color
         Return Color.White
     End Function
-    Friend Sub SetSubItemForeColor(a, b As Color)
+    Friend Sub SetSubItemForeColor(a As Object, b As Color)
         CType(a, ListViewItem.ListViewSubItem).ForeColor = b
     End Sub
     Friend Function ParseDate(a) As DateTime
@@ -56,10 +56,10 @@ Partial Friend Module RosterPrintHelper
         ' twice per cell.
         AddHandler CType(a, System.Windows.Forms.DataGridView).CellFormatting, CType(b, System.Windows.Forms.DataGridViewCellFormattingEventHandler)
     End Sub
-    Friend Sub SetColumnReadOnly(a, b As Boolean)
+    Friend Sub SetColumnReadOnly(a As Object, b As Boolean)
         CType(a, System.Windows.Forms.DataGridViewColumn).ReadOnly = b
     End Sub
-    Friend Sub SetColumnDisplayIndex(a, b As Integer)
+    Friend Sub SetColumnDisplayIndex(a As Object, b As Integer)
         ' Changing DisplayIndex shifts the display order of the other columns to make room.
         CType(a, System.Windows.Forms.DataGridViewColumn).DisplayIndex = b
     End Sub
@@ -71,7 +71,7 @@ Partial Friend Module RosterPrintHelper
         ' inherits from it.
         Return CType(a, System.Windows.Forms.DataGridViewColumn).DefaultCellStyle
     End Function
-    Friend Sub SetCellStyleAlignment(a, b As System.Windows.Forms.DataGridViewContentAlignment)
+    Friend Sub SetCellStyleAlignment(a As Object, b As System.Windows.Forms.DataGridViewContentAlignment)
         CType(a, System.Windows.Forms.DataGridViewCellStyle).Alignment = b
     End Sub
     Friend Sub SetColumnCellTemplate(a, b)
@@ -83,7 +83,7 @@ Partial Friend Module RosterPrintHelper
     Friend Sub SetCellStyleFormat(a, b)
         CType(a, System.Windows.Forms.DataGridViewCellStyle).Format = DirectCast(b, String)
     End Sub
-    Friend Sub SetColumnWidth(a, b As Integer)
+    Friend Sub SetColumnWidth(a As Object, b As Integer)
         CType(a, System.Windows.Forms.DataGridViewColumn).Width = b
     End Sub
     Friend Sub SetBandTag(a, b)
@@ -103,13 +103,13 @@ Partial Friend Module RosterPrintHelper
         ' RowCount includes the new-row placeholder when the grid allows users to add rows.
         Return CType(a, System.Windows.Forms.DataGridView).RowCount
     End Function
-    Friend Function GetGridRowAt(a, b As Integer) As Object
+    Friend Function GetGridRowAt(a As Object, b As Integer) As Object
         Return CType(a, System.Windows.Forms.DataGridViewRowCollection).Item(b)
     End Function
     Friend Function GetRowCells(a) As Object
         Return CType(a, System.Windows.Forms.DataGridViewRow).Cells
     End Function
-    Friend Function GetRowCellAt(a, b As Integer) As Object
+    Friend Function GetRowCellAt(a As Object, b As Integer) As Object
         Return CType(a, System.Windows.Forms.DataGridViewCellCollection).Item(b)
     End Function
     Friend Function GetCellValue(a) As Object
@@ -132,7 +132,7 @@ Partial Friend Module RosterPrintHelper
     Friend Function GetBandIndex(a) As Integer
         Return CType(a, System.Windows.Forms.DataGridViewBand).Index
     End Function
-    Friend Function GetGridColumnAt(a, b As Integer) As Object
+    Friend Function GetGridColumnAt(a As Object, b As Integer) As Object
         Return CType(a, System.Windows.Forms.DataGridViewColumnCollection).Item(b)
     End Function
     Friend Function ConcatObjects(a, b) As Object
@@ -152,7 +152,7 @@ Partial Friend Module RosterPrintHelper
     Friend Function GetBaseCollectionCount(a) As Integer
         Return CType(a, System.Windows.Forms.BaseCollection).Count
     End Function
-    Friend Function IsObjectEqual(a, b, c As Boolean) As Boolean
+    Friend Function IsObjectEqual(a As Object, b As Object, c As Boolean) As Boolean
         ' Late-bound equality treats Nothing as the other side's default, so Nothing equals both
         ' "" and 0.
         Return a = b
@@ -168,7 +168,7 @@ Partial Friend Module RosterPrintHelper
     Friend Function GetConvertEventValue(a) As Object
         Return CType(a, System.Windows.Forms.ConvertEventArgs).Value
     End Function
-    Friend Function IsObjectNotEqual(a, b, c As Boolean) As Boolean
+    Friend Function IsObjectNotEqual(a As Object, b As Object, c As Boolean) As Boolean
         Return a <> b
     End Function
     Friend Sub SetConvertEventValue(a, b)
@@ -192,10 +192,10 @@ Partial Friend Module RosterPrintHelper
     Friend Function GetOverrideActualSales(a, b) As Single
         Return CType(a, clRoster.clDay).OverrideActualSales(DirectCast(b, String))
     End Function
-    Friend Function GetActualSales(a, Day As Integer, b) As Single
+    Friend Function GetActualSales(a As Object, Day As Integer, b As Object) As Single
         Return CType(a, clSubmitted).ActualSales(Day, DirectCast(b, String))
     End Function
-    Friend Function GetDay(a, Index As Integer) As Object
+    Friend Function GetDay(a As Object, Index As Integer) As Object
         Return CType(a, clRoster).Days(Index)
     End Function
     Friend Function DivideValues(a, b) As Object
@@ -225,7 +225,7 @@ Partial Friend Module RosterPrintHelper
         ' transparent blue.
         Return Color.FromArgb(a)
     End Function
-    Friend Sub SetCellStyleBackColor(a, b As Color)
+    Friend Sub SetCellStyleBackColor(a As Object, b As Color)
         CType(a, System.Windows.Forms.DataGridViewCellStyle).BackColor = b
     End Sub
     Friend Function GetControlFont(a) As Object
@@ -234,7 +234,7 @@ Partial Friend Module RosterPrintHelper
     Friend Sub SetCellStyleFont(a, b)
         CType(a, System.Windows.Forms.DataGridViewCellStyle).Font = CType(b, System.Drawing.Font)
     End Sub
-    Friend Sub SetCellStyleForeColor(a, b As Color)
+    Friend Sub SetCellStyleForeColor(a As Object, b As Color)
         CType(a, System.Windows.Forms.DataGridViewCellStyle).ForeColor = b
     End Sub
     Friend Function ParseSingleText(a) As Single
@@ -250,7 +250,7 @@ Partial Friend Module RosterPrintHelper
     Friend Function UseCustomAwardForTimesheet(a, b) As Object
         Return _comodMain.UseCustomisedAwardFromTimesheetOrServer(CType(a, clSubmitted), CType(b, ObsaTo.Core.CustomisedAward))
     End Function
-    Friend Function ShowDateDialog(a, b As Date, c As Boolean) As Object
+    Friend Function ShowDateDialog(a As Object, b As Date, c As Boolean) As Object
         Return App.RosterHelpers.GetSubmittedForPrinting(CType(a, Form), b, c)
     End Function
     Friend Function GetStaffEntryCount(a) As Integer

@@ -35,7 +35,7 @@ Partial Module RosterPrintHelper
 
         For i As Integer = 0 To 6
             Select Case rosterType
-                Case enumRosterType.WeeklyDate
+                Case enumRosterType.NORMAL_ROSTER
                     lvw.Columns.Add(Format(dateDate.AddDays(i), "dd-MMM-yyyy"), nColumnWidth, HorizontalAlignment.Right)
                 Case Else
                     lvw.Columns.Add(GetWeekdayNameFromIndex(i, GarviDex.StartingWeekDayIndex, True) & " ($)", nColumnWidth, HorizontalAlignment.Right)
@@ -45,7 +45,7 @@ Partial Module RosterPrintHelper
             lvw.Columns.Add("Total 1 ($)", nColumnWidth, HorizontalAlignment.Right)
             For i As Integer = 7 To 13
                 Select Case rosterType
-                    Case enumRosterType.WeeklyDate
+                    Case enumRosterType.NORMAL_ROSTER
                         lvw.Columns.Add(Format(dateDate.AddDays(i), "dd-MMM-yyyy"), nColumnWidth, HorizontalAlignment.Right)
                     Case Else
                         lvw.Columns.Add(GetWeekdayNameFromIndex(i, GarviDex.StartingWeekDayIndex, True) & " ($)", nColumnWidth, HorizontalAlignment.Right)
@@ -73,7 +73,7 @@ Partial Module RosterPrintHelper
 
             ' Dated weekly rosters use the pay group in force on dateDate. All other rosters use
             ' the current one.
-            If rosterType = enumRosterType.WeeklyDate Then
+            If rosterType = enumRosterType.NORMAL_ROSTER Then
                 objStaffStart = Groups.GetPayGroupAt(dateDate)
             Else
                 objStaffStart = Groups.Current

@@ -73,7 +73,7 @@ Partial Module RosterPrintHelper
         Dim HoursRoster As New clHoursRoster()
 
         Dim RosterType As enumRosterType
-        Dim oPayGroup As clGroups.clPayGroup = If(CurrentSubmitted.PayGroups.Groups.Count > 0, If(RosterType = enumRosterType.ProposedRoster, CurrentSubmitted.PayGroups, Groups.Current), If(RosterType = enumRosterType.ProposedRoster, Groups.GetPayGroupAt(dtStartDate), Groups.Current))
+        Dim oPayGroup As clGroups.clPayGroup = If(CurrentSubmitted.PayGroups.Groups.Count > 0, If(RosterType = enumRosterType.NORMAL_ROSTER, CurrentSubmitted.PayGroups, Groups.Current), If(RosterType = enumRosterType.NORMAL_ROSTER, Groups.GetPayGroupAt(dtStartDate), Groups.Current))
 
         Dim CurrentPays As New clPays()
         Dim RosterClockTimes As New clClockTimes
@@ -132,7 +132,7 @@ Partial Module RosterPrintHelper
 
         Dim ixDay As Integer
         For ixDay = 0 To 6
-            If RosterType = enumRosterType.ProposedRoster Then
+            If RosterType = enumRosterType.NORMAL_ROSTER Then
                 _LvRoster.Columns.Add(Format(dtStartDate.AddDays(ixDay), StringTable.StringTable.GetMessageText(246070)), DayWidth, HorizontalAlignment.Center)
             Else
                 _LvRoster.Columns.Add(_comodMain.GetWeekdayNameFromIndex(ixDay, GarviDex.StartingWeekDayIndex, True) & StringTable.StringTable.GetMessageText(17374), DayWidth, HorizontalAlignment.Center)
@@ -142,7 +142,7 @@ Partial Module RosterPrintHelper
         If GarviDex.FortnightlyRoster Then
             _LvRoster.Columns.Add(StringTable.StringTable.GetMessageText(235826), DayWidth, HorizontalAlignment.Center)
             For ixDay = 7 To 13
-                If RosterType = enumRosterType.ProposedRoster Then
+                If RosterType = enumRosterType.NORMAL_ROSTER Then
                     _LvRoster.Columns.Add(Format(dtStartDate.AddDays(ixDay), StringTable.StringTable.GetMessageText(246070)), DayWidth, HorizontalAlignment.Center)
                 Else
                     _LvRoster.Columns.Add(_comodMain.GetWeekdayNameFromIndex(ixDay, GarviDex.StartingWeekDayIndex, True) & StringTable.StringTable.GetMessageText(17374), DayWidth, HorizontalAlignment.Center)

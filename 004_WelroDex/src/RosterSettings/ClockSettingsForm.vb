@@ -25,6 +25,8 @@ Partial Friend Class ClockSettingsForm
     'Required by the Windows Form Designer
     Private _components As System.ComponentModel.IContainer
 
+    ' Repeats, under renamed names that nothing uses, the designer fields of ClockSettingsForm.2.Designer.vb and .3.designer.vb, which are built.
+#If False Then
     ''' <summary>
     ''' With WithEvents, any Handles clause bound to these fields follows the field. Assigning a new
     ''' control detaches the handlers from the old instance and attaches them to the new one, and
@@ -110,6 +112,7 @@ Partial Friend Class ClockSettingsForm
     Friend WithEvents _enableMobileProximityCheck As WelroDex.uctGroupCheck
     Friend WithEvents _mobileSettingsButton As System.Windows.Forms.Button
     Friend WithEvents _enableOnboardingCheck As System.Windows.Forms.CheckBox
+#End If
 
     ''' <summary>
     ''' Starts as Nothing rather than an empty string. A comparison by value treats the two alike,
@@ -130,5 +133,136 @@ Partial Friend Class ClockSettingsForm
     ''' </summary>
     Private _onboardingConfig As WelroDex.frmOnboardingConfig
 
+    Friend Shared Function LookupControlById(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetApplication() As Object
+        Return Global.App.RosterHelpers.GetApplication()
+    End Function
+
+    Friend Shared Function GetAssemblyName(ByVal info As Object) As Object
+        Return Global.App.RosterHelpers.GetAssemblyName(info)
+    End Function
+
+    Friend Shared Sub SetCheckBoxChecked(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetCheckBoxChecked(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetFormText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmMultiSiteTimeSheets.SetFormText(target, value)
+    End Sub
+
+    Friend Shared Sub SetNumericValue(ByVal a As Object, ByVal b As Decimal)
+        Global.WelroDex.frmNewLookSettingsLeave.SetNumericValue(a, b)
+    End Sub
+
+    Friend Shared Function GetAdjustComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).cboAdjust
+    End Function
+
+    Friend Shared Function GetAppInfo(ByVal target As Object) As Object
+        Return DirectCast(target, ApplicationServices.ApplicationBase).Info
+    End Function
+
+    Friend Shared Function GetBreakToleranceGroup(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).grpBreakTolerance
+    End Function
+
+    Friend Shared Function GetBreakToleranceUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).updBreakTolerance
+    End Function
+
+    Friend Shared Function GetClockInToleranceUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).updClockInTolerance
+    End Function
+
+    Friend Shared Function GetClockOutLateUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).updClockOutLate
+    End Function
+
+    Friend Shared Function GetClockOutToleranceUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).updClockOutTolerance
+    End Function
+
+    Friend Shared Function GetDeptPromptInTimeCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkDeptpromptintime
+    End Function
+
+    Friend Shared Function GetExceptionMessage(ByVal target As Object) As Object
+        Return DirectCast(target, Exception).Message
+    End Function
+
+    Friend Shared Function GetFillFwdAndBackRadio(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).rd_EOD_ClockOn_FillFwdandBack
+    End Function
+
+    Friend Shared Function GetFirstTimesheetPicker(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).dtpFirstTimesheet
+    End Function
+
+    Friend Shared Function GetMobileClockProximityCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkEnableMobileClockProximity
+    End Function
+
+    Friend Shared Function GetPayByClockTimesGroup(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).grpPayByClockTimes
+    End Function
+
+    Friend Shared Function GetRegistry(ByVal target As Object) As Object
+        Return DirectCast(target, Devices.ServerComputer).Registry
+    End Function
+
+    Friend Shared Function GetReplaceOnlyWithinIntervalRadio(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).rd_EOD_ClockOn_ReplaceOnlywithinClockInterval
+    End Function
+
+    Friend Shared Function GetRolePromptInTimeCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkrolepromptintime
+    End Function
+
+    Friend Shared Function GetSalesPercentByDeptCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkSalesPercentByDept
+    End Function
+
+    Friend Shared Function GetShowSalesCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkShowSales
+    End Function
+
+    Friend Shared Function GetShowYesterdayCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkShowYesterday
+    End Function
+
+    Friend Shared Function GetStaffOnboardingCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkEnableStaffOnboarding
+    End Function
+
+    Friend Shared Function GetUseCombinedLeaveFormCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).chkUseCombinedLeaveForm
+    End Function
+
+    Friend Shared Function GetWeeksLabel(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).lblWeeks
+    End Function
+
+    Friend Shared Function GetYesterdaysEodBeforePicker(ByVal target As Object) As Object
+        Return DirectCast(target, ClockSettingsForm).dtpYesterdaysEODBefore
+    End Function
+
+    Friend Shared Sub SetSelectedIndex(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ComboBox).SelectedIndex = value
+    End Sub
+
+    Friend Shared Function IsChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
 End Class
 End Namespace

@@ -46,7 +46,7 @@ Namespace SiteSync
             End If
 
             oGarviDexSite = _comodFiles.GarviDex.Sites(iSiteIndex)
-            SiteStartup.StartupTasks.OpenSite(owner, oGarviDexSite.Server & Localization.StringTable.GetMessageText(210402), _comodFiles.Paths(oGarviDexSite.Server & Localization.StringTable.GetMessageText(210402), oGarviDexSite.SiteName), oGarviDexSite.SiteName, oGarviDexSite.Password, False)
+            StartupHelpers.StartupTasks.ConnectToSite(owner, oGarviDexSite.Server & Localization.StringTable.GetMessageText(210402), _comodFiles.Paths(oGarviDexSite.Server & Localization.StringTable.GetMessageText(210402), oGarviDexSite.SiteName), oGarviDexSite.SiteName, oGarviDexSite.Password, False)
 
             ' On a failed read only GarviDex is restored, and the function stops without returning
             ' to the previous site.
@@ -69,14 +69,14 @@ Namespace SiteSync
             ' This returns to the site that was active before the switch, or to the main site when
             ' that was the active one.
             If RosterHelpers.DefaultSiteName <> _comodFiles.Access.MainSiteName AndAlso oNewSite IsNot Nothing Then
-                SiteStartup.StartupTasks.OpenSite(owner, oNewSite.Server & Localization.StringTable.GetMessageText(210402), _comodFiles.Paths(oNewSite.Server & Localization.StringTable.GetMessageText(210402), oNewSite.Username), oNewSite.Username, oNewSite.InstallCode, False)
+                StartupHelpers.StartupTasks.ConnectToSite(owner, oNewSite.Server & Localization.StringTable.GetMessageText(210402), _comodFiles.Paths(oNewSite.Server & Localization.StringTable.GetMessageText(210402), oNewSite.Username), oNewSite.Username, oNewSite.InstallCode, False)
                 RosterHelpers.DefaultSiteName = oNewSite.Name
                 _comodFiles.GarviDex = _comodMain.Clone(oGarviDexSettingsOld)
                 ' The snapshot is already a clone, so it is assigned directly.
                 _comodFiles.Batches = oBatchesOld
                 _comodFiles.Groups = _comodMain.Clone(oGroupsOld)
             Else
-                SiteStartup.StartupTasks.OpenMainSite(owner, False, False)
+                StartupHelpers.StartupTasks.ShowNoMainSite(owner, False, False)
                 RosterHelpers.DefaultSiteName = _comodFiles.Access.MainSiteName
                 _comodFiles.GarviDex = _comodMain.Clone(oGarviDexSettingsOld)
                 _comodFiles.Batches = oBatchesOld

@@ -55,5 +55,32 @@ Partial Class StaffListForm
         End Try
     End Sub
 
+    Friend Shared Function GetStringResource(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CloneAccess(ByVal access As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.CloneAccess(access)
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffList As Object, ByVal staffName As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.FindStaffIndex(staffList, staffName, IncludeTerminated)
+    End Function
+
+    Friend Shared Function IsStaffTerminated(ByVal item As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsStaffTerminated(item)
+    End Function
+
+    Friend Shared Sub SetLabelText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetLabelText(target, value)
+    End Sub
+
+    Friend Shared Function GetFilterOnboardingLabel(ByVal target As Object) As Object
+        Return DirectCast(target, StaffListForm).lblFilterOnboardingStaff
+    End Function
+
+    Friend Shared Function GetTotalStaffLabel(ByVal target As Object) As Object
+        Return DirectCast(target, StaffListForm).lblTotalStaff
+    End Function
 End Class
 End Namespace

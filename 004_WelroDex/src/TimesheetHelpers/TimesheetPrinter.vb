@@ -225,7 +225,7 @@ Module TimesheetPrinter
 
     ' The loop can replace the loaded pay groups with each site's batch, so the site files are
     ' reloaded before the summaries are built.
-    StartupHelpers.StartupTasks.ReloadSiteFiles(frm, True, False)
+    StartupHelpers.StartupTasks.ShowNoMainSite(frm, True, False)
 
     ' The merge must run before SummaryData, or reallocated hours are summarised under the site
     ' they were worked at.
@@ -636,7 +636,7 @@ Module TimesheetPrinter
               Dim clday As clSubmitted.clDay = timesheet.Rows(staffrow).Days(di)
               Dim rowdetail As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
 
-              rowdetail.Cells.AddText(Format(perioddate.AddDays(di), "ddd dd MMM yyyy"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+              rowdetail.Cells.AddText(Format(perioddate.AddDays(di), "ddd dd MMM yyyy"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
               Dim totalmin As Integer = 0
 
@@ -647,11 +647,11 @@ Module TimesheetPrinter
               End If
 
               If totalmin = 0 Then
-                rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               Else
                 detectedtotals = True
                 ' Hours to two decimals, so 135 minutes prints as 2.25.
-                rowdetail.Cells.AddText(Format(totalmin / 60, "#0.00"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText(Format(totalmin / 60, "#0.00"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               End If
               totals(0) += totalmin
 
@@ -662,10 +662,10 @@ Module TimesheetPrinter
               End If
 
               If totalmin = 0 Then
-                rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               Else
                 detectedtotals = True
-                rowdetail.Cells.AddText(Format(totalmin / 60, "#0.00"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText(Format(totalmin / 60, "#0.00"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               End If
               totals(1) += totalmin
               If splitBySite = True Then
@@ -682,7 +682,7 @@ Module TimesheetPrinter
                 If daytoinclude = True Then
                   If splits(si).Span.Minutes > 0 Then detectedtotals = True
 
-                  rowdetail.Cells.AddText(SplitTime(splits(si)), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                  rowdetail.Cells.AddText(SplitTime(splits(si)), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
                   ' A split's minutes count toward its column total only when it has no role or
                   ' its role is counted in worked hours. The cell is shown either way.
@@ -711,13 +711,13 @@ Module TimesheetPrinter
       secdetail.HeadingRows.Add(headerrow)
       Dim totalrow As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
 
-      totalrow.Cells.AddText("Total", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+      totalrow.Cells.AddText("Total", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
       For i As Integer = 0 To maxsplits + 1
         If totals(i) = 0 Then
-          totalrow.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+          totalrow.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
         Else
-          totalrow.Cells.AddText(Format(totals(i) / 60, "#0.00"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+          totalrow.Cells.AddText(Format(totals(i) / 60, "#0.00"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
         End If
       Next
 
@@ -904,7 +904,7 @@ Module TimesheetPrinter
               Dim rowdetail As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
 
 
-              rowdetail.Cells.AddText(Format(perioddate.AddDays(di), "ddd dd MMM yyyy"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+              rowdetail.Cells.AddText(Format(perioddate.AddDays(di), "ddd dd MMM yyyy"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
               Dim totalmin As Integer = 0
 
@@ -915,11 +915,11 @@ Module TimesheetPrinter
               End If
 
               If totalmin = 0 Then
-                rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               Else
                 detectedtotals = True
                 ' Daily values print in hours to four decimals, so 50 minutes shows as 0.8333.
-                rowdetail.Cells.AddText(Format(Math.Round(totalmin / 60, 4), "###0.0000"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText(Format(Math.Round(totalmin / 60, 4), "###0.0000"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               End If
 
               totals(0) += totalmin
@@ -931,16 +931,16 @@ Module TimesheetPrinter
               End If
 
               If totalmin = 0 Then
-                rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               Else
                 detectedtotals = True
-                rowdetail.Cells.AddText(Format(Math.Round(totalmin / 60, 4), "###0.0000"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText(Format(Math.Round(totalmin / 60, 4), "###0.0000"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               End If
 
               ' Placeholder cells for every known column let the values below be written into them
               ' by index.
               For ii As Integer = 0 To deptcol.Count - 1
-                rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
               Next
 
               totals(1) += totalmin
@@ -962,10 +962,10 @@ Module TimesheetPrinter
                     ReDim Preserve totals(totals.Length)
 
                     For bi As Integer = 0 To secdetail.Rows.Count - 1
-                      secdetail.Rows.Item(bi).Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                      secdetail.Rows.Item(bi).Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
                     Next bi
 
-                    rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                    rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
                     coli = deptcol.Count - 1
                   End If
@@ -1016,13 +1016,13 @@ Module TimesheetPrinter
 
           Dim rowdetail As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
 
-          rowdetail.Cells.AddText("Adjustments", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+          rowdetail.Cells.AddText("Adjustments", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
-          rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
-          rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+          rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
+          rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
           For bi As Integer = 0 To deptcol.Count - 1
-            rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+            rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
           Next
 
           For ci As Integer = 0 To timesheet.Columns.Count - 1
@@ -1037,10 +1037,10 @@ Module TimesheetPrinter
                 ReDim Preserve totals(totals.Length)
 
                 For bi As Integer = 0 To secdetail.Rows.Count - 1
-                  secdetail.Rows.Item(bi).Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                  secdetail.Rows.Item(bi).Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
                 Next bi
 
-                rowdetail.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+                rowdetail.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
                 coli = deptcol.Count - 1
               End If
@@ -1069,15 +1069,15 @@ Module TimesheetPrinter
       ' have been appended along the way.
       secdetail.HeadingRows.Add(headerrow)
       Dim totalrow As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-      totalrow.Cells.AddText("Total", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+      totalrow.Cells.AddText("Total", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
 
       ' Totals are in minutes: index 0 is total hours, index 1 is worked hours, and the rest
       ' follow deptcol. 135 minutes prints as 2.25.
       For i As Integer = 0 To deptcol.Count + 1
         If totals(i) = 0 Then
-          totalrow.Cells.AddText("", enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+          totalrow.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
         Else
-          totalrow.Cells.AddText(Format(Math.Round(totals(i) / 60, 2), "#0.00"), enumTextAlignment.None, enumBorders.All, enumBorders.All, False, Nothing)
+          totalrow.Cells.AddText(Format(Math.Round(totals(i) / 60, 2), "#0.00"), enumTextAlignment.NotSet, enumBorders.All, enumBorders.All, False, Nothing)
         End If
 
       Next

@@ -261,7 +261,7 @@ Module PayrollTimesheetImporter
         Dim Heading As New clPrintData.HeadingRowDetail(40, enumTextAlignment.MiddleCentre, 14, FontStyle.Bold, False)
 
         For ix As Integer = 0 To RosDT.Columns.Count - 1
-            Heading.Cells.AddText(RosDT.Columns(ix).Caption, enumTextAlignment.Automatic, clPrintData.enumBorders.Automatic, clPrintData.enumBorders.Automatic, False, Nothing)
+            Heading.Cells.AddText(RosDT.Columns(ix).Caption, enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
         Next
         RosterService.HeadingRows.Add(Heading)
 
@@ -269,7 +269,7 @@ Module PayrollTimesheetImporter
             Dim Body As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
 
             For Tx As Integer = 0 To RosDT.Columns.Count - 1
-                Body.Cells.AddText(RosDT.Rows(Fix)(Tx).ToString(), enumTextAlignment.Automatic, clPrintData.enumBorders.Automatic, clPrintData.enumBorders.Automatic, False, Nothing)
+                Body.Cells.AddText(RosDT.Rows(Fix)(Tx).ToString(), enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
             Next
 
             Dim MeasureLabel As New Label

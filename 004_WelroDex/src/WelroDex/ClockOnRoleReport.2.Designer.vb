@@ -2,24 +2,42 @@ Namespace WelroDex
 Partial Class ClockOnRoleReport
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents StartDatePicker As System.Windows.Forms.DateTimePicker
-    Friend WithEvents EndDatePicker As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtpStartDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtpEndDate As System.Windows.Forms.DateTimePicker
+    ' repeats Label1 in ClockOnRoleReport.8.vb (the control InitializeComponent creates)
+#If False Then
     Friend WithEvents StartDateLabel As System.Windows.Forms.Label
+#End If
+    ' repeats Label2 in ClockOnRoleReport.8.vb (the control InitializeComponent creates)
+#If False Then
     Friend WithEvents EndDateLabel As System.Windows.Forms.Label
+#End If
+    ' repeats Label3 in ClockOnRoleReport.8.vb (the control InitializeComponent creates)
+#If False Then
     Friend WithEvents ExceptionsLabel As System.Windows.Forms.Label
-    Friend WithEvents ExceptionsGrid As C1.Win.C1FlexGrid.C1FlexGrid
-    Friend WithEvents RefreshButton As System.Windows.Forms.Button
-    Friend WithEvents PrintButton As System.Windows.Forms.Button
+#End If
+    Friend WithEvents grdExceptions As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents butRefresh As System.Windows.Forms.Button
+    Friend WithEvents butPrint As System.Windows.Forms.Button
+    ' repeats SplitContainer1 in ClockOnRoleReport.7.vb (the control InitializeComponent creates)
+#If False Then
     Friend WithEvents MainSplitContainer As System.Windows.Forms.SplitContainer
-    Friend WithEvents SitesGrid As C1.Win.C1FlexGrid.C1FlexGrid
-    Friend WithEvents CloseButton As System.Windows.Forms.Button
+#End If
+    Friend WithEvents grdsites As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents butClose As System.Windows.Forms.Button
+    ' repeats Panel1 in ClockOnRoleReport.8.vb (the control InitializeComponent creates)
+#If False Then
     Friend WithEvents LeftPanel As System.Windows.Forms.Panel
-    Friend WithEvents SelectSitesCheckBox As System.Windows.Forms.CheckBox
+#End If
+    Friend WithEvents chkSelSites As System.Windows.Forms.CheckBox
+    ' repeats Panel2 in ClockOnRoleReport.8.vb (the control InitializeComponent creates)
+#If False Then
     Friend WithEvents RightPanel As System.Windows.Forms.Panel
-    Friend WithEvents ExportSiteCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents ExportStaffCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents ShowRosterCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents ShowClockCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents ShowPaidCheckBox As System.Windows.Forms.CheckBox
+#End If
+    Friend WithEvents chkExpSite As System.Windows.Forms.CheckBox
+    Friend WithEvents chkexpstaff As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowRoster As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowClock As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkShowPaid As System.Windows.Forms.CheckBox
 End Class
 End Namespace

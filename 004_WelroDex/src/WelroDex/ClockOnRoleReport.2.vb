@@ -28,7 +28,7 @@ Partial Public Class ClockOnRoleReport
         SetupGrid()
 
         ' Equal dates pass; only a start after the end is rejected.
-        If dtpToDate.Value >= dtpFromDate.Value Then
+        If dtpEndDate.Value >= dtpStartDate.Value Then
 
             Dim oThread As New ProgressDlg("Updating data for - " & Me.Text, AddressOf RefreshInfo, False)
             Helpers2.SkinModule.SkinFormAndFitScreen(oThread, True)

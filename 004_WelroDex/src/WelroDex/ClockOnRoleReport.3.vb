@@ -54,12 +54,12 @@ Partial Public Class ClockOnRoleReport
         sLoggedInUsername = ""
 
         If sSiteName = Access.MainSiteName Then
-          SiteDialogs.Instance2.ConnectToSite(Nothing, sServer & CStr(GetResourceText(210402)), Paths(sServer & CStr(GetResourceText(210402)), sUsername), sUsername, sInstallCode, False)
+          StartupHelpers.StartupTasks.ConnectToSite(Nothing, sServer & CStr(GetResourceText(210402)), Paths(sServer & CStr(GetResourceText(210402)), sUsername), sUsername, sInstallCode, False)
           App.RosterHelpers.CurrentUsername = sUsername
           App.RosterHelpers.DefaultSiteName = Access.MainSiteName
           sLoggedInUsername = sUsername
         ElseIf Not bUsingMultipleSites Then
-          SiteDialogs.Instance2.ShowNoMainSite(Nothing, True, False)
+          StartupHelpers.StartupTasks.ShowNoMainSite(Nothing, True, False)
           App.RosterHelpers.CurrentUsername = modSession.Username
           If iSiteindex <> -1 Then
             App.RosterHelpers.DefaultSiteName = Access.Sites(iSiteindex).Name
@@ -67,7 +67,7 @@ Partial Public Class ClockOnRoleReport
           sLoggedInUsername = modSession.Username
         ElseIf iSiteindex <> -1 Then
           oSite = Access.Sites(iSiteindex)
-          SiteDialogs.Instance2.ConnectToSite(Nothing, oSite.Server & CStr(GetResourceText(210402)), Paths(oSite.Server & CStr(GetResourceText(210402)), oSite.Username), oSite.Username, oSite.InstallCode, False)
+          StartupHelpers.StartupTasks.ConnectToSite(Nothing, oSite.Server & CStr(GetResourceText(210402)), Paths(oSite.Server & CStr(GetResourceText(210402)), oSite.Username), oSite.Username, oSite.InstallCode, False)
           App.RosterHelpers.CurrentUsername = oSite.Username
           App.RosterHelpers.DefaultSiteName = oSite.Name
           sLoggedInUsername = oSite.Username
@@ -90,7 +90,7 @@ Partial Public Class ClockOnRoleReport
 
     ' The session is restored before the user and site names are reset, and the holidays are
     ' re-read last so they match the original site.
-    SiteDialogs.Instance2.ShowNoMainSite(Nothing, True, False)
+    StartupHelpers.StartupTasks.ShowNoMainSite(Nothing, True, False)
     GarviDex = Clone(oGarviDexSettings)
     ReadDepartments(Nothing, False, False, True)
 

@@ -109,7 +109,7 @@ Partial Public Class ClockOnRoleReport
     End Sub
 
     Private Sub HandleFormLoad(sender As Object, e As System.EventArgs)
-        Timer1.Enabled = False
+        tmrLoad.Enabled = False
         ' Handlers fired by LoadSiteList and SetupGrid skip their work until this is reset.
         IsLoaded = True
         LoadSiteList()

@@ -30,7 +30,7 @@ Partial Class ClockOnRoleReport
         Me.chkDepts = New System.Windows.Forms.CheckBox()
         Me.butToXL = New System.Windows.Forms.Button()
         Me.chkCombineRoleandDept = New System.Windows.Forms.CheckBox()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.tmrLoad = New System.Windows.Forms.Timer(Me.components)
         CType(Me.grdExceptions, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SplitContainer1.Panel1.SuspendLayout()

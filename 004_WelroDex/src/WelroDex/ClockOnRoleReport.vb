@@ -6,8 +6,10 @@ Partial Public Class ClockOnRoleReport
     Inherits System.Windows.Forms.Form
 
     'Required by the Windows Form Designer
-    Private _components As System.ComponentModel.IContainer
+    Private components As System.ComponentModel.IContainer
 
+    ' repeats chkBookedLeave, cmbStaffList, Label4, chkDepts, butToXL, chkCombineRoleandDept, tmrLoad in ClockOnRoleReport.2.vb
+#If False Then
     Friend WithEvents BookedLeaveCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents StaffListComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents StaffLabel As System.Windows.Forms.Label
@@ -19,6 +21,7 @@ Partial Public Class ClockOnRoleReport
     ''' directly.
     ''' </summary>
     Friend WithEvents LoadTimer As System.Windows.Forms.Timer
+#End If
 
     Private _reportType As eReportType
 
@@ -28,10 +31,10 @@ Partial Public Class ClockOnRoleReport
         Try
             ' Components are released only on an explicit Dispose. When called from the finalizer,
             ' disposing is False and other managed objects may already be finalized, so they must
-            ' not be touched. _components stays Nothing when no designer component needed a
+            ' not be touched. components stays Nothing when no designer component needed a
             ' container.
-            If disposing AndAlso _components IsNot Nothing Then
-                _components.Dispose()
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
             End If
         Finally
             ' This sits in the Finally so the base form still releases its window handle and child
@@ -40,5 +43,148 @@ Partial Public Class ClockOnRoleReport
         End Try
     End Sub
 
+    Friend Shared Function GetResourceText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub ClearStringList(ByVal list As Object)
+        Global.WelroDex.frmMultiSiteTimeSheets.ClearStringList(list)
+    End Sub
+
+    Friend Shared Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function ContainsText(ByVal text As Object, ByVal search As Object) As Boolean
+        Return Global.WelroDex.clsSiteFiles.ContainsText(text, search)
+    End Function
+
+    Friend Shared Function ConvertStaffForPrinting(ByVal staffList As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertStaffForPrinting(staffList)
+    End Function
+
+    Friend Shared Function ConvertToText(ByVal value As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertToText(value)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetCurrentTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetListCount(ByVal list As Object) As Integer
+        Return Global.App.RosterHelpers.GetListCount(list)
+    End Function
+
+    Friend Shared Function GetPickerDate(ByVal a As Object) As Date
+        Return Global.WelroDex.frmNewLookSettingsRoster.GetPickerDate(a)
+    End Function
+
+    Friend Shared Function GetSplitCount(ByVal splits As Object) As Integer
+        Return Global.App.RosterHelpers.GetSplitCount(splits)
+    End Function
+
+    Friend Shared Function GetTableRows(ByVal table As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.GetTableRows(table)
+    End Function
+
+    Friend Shared Function GetTimeHour(ByVal time As Object) As Integer
+        Return Global.WelroDex.clsSiteFiles.GetTimeHour(time)
+    End Function
+
+    Friend Shared Function GetTimeMinute(ByVal time As Object) As Integer
+        Return Global.WelroDex.clsSiteFiles.GetTimeMinute(time)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function ParseDate(ByVal a As Object) As Date
+        Return Global.RosterPrinting2.RosterPrintHelper.ParseDate(a)
+    End Function
+
+    Friend Shared Function SplitText(ByVal text As Object, ByVal separators As Object) As Object
+        Return Global.WelroDex.Xero.modXero.SplitText(text, separators)
+    End Function
+
+    Friend Shared Function GetBookedLeaveCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkBookedLeave
+    End Function
+
+    Friend Shared Function GetClockCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clClockTimes.clClock)).Count
+    End Function
+
+    Friend Shared Function GetCombineRoleDeptCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkCombineRoleandDept
+    End Function
+
+    Friend Shared Function GetDayTotalMinutes(ByVal target As Object) As Integer
+        Return DirectCast(target, clSubmitted.clDay).TotalMinutes
+    End Function
+
+    Friend Shared Function GetDeptsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkDepts
+    End Function
+
+    Friend Shared Function GetExpSiteCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkExpSite
+    End Function
+
+    Friend Shared Function GetLeaveDateCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clsLeaveDates.clsLeaveDate)).Count
+    End Function
+
+    Friend Shared Function GetPaidSplitCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clSubmitted.clPaidSplit)).Count
+    End Function
+
+    Friend Shared Function GetShowClockCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkShowClock
+    End Function
+
+    Friend Shared Function GetShowPaidCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).ChkShowPaid
+    End Function
+
+    Friend Shared Function GetShowRosterCheck(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkShowRoster
+    End Function
+
+    Friend Shared Function GetStaffItemCode(ByVal target As Object) As Object
+        Return DirectCast(target, ObsaTo.Core.StaffListItem).Code
+    End Function
+
+    Friend Shared Function GetStaffListCombo(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).cmbStaffList
+    End Function
+
+    Friend Shared Function GetStaffListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, ObsaTo.Core.APICustomMongoList(Of ObsaTo.Core.StaffListItem)).Count
+    End Function
+
+    Friend Shared Sub SetDisplayMember(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, ListControl).DisplayMember = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetSelectedIndex(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ComboBox).SelectedIndex = value
+    End Sub
+
+    Friend Shared Sub SetGridDataSource(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmStaffEdit_API.SetGridDataSource(target, value)
+    End Sub
 End Class
 End Namespace

@@ -4,6 +4,14 @@ Public Class DelayCursor
     Private ctrl As Control
     Private SaveCursor As Cursor
     Private disposed As Boolean
+    ''' <summary>
+    ''' Shows the wait cursor over the control until this is disposed, then puts its cursor back.
+    ''' </summary>
+    Public Sub New(ByVal ctrl As Control)
+        Me.ctrl = ctrl
+        SaveCursor = ctrl.Cursor
+        ctrl.Cursor = Cursors.WaitCursor
+    End Sub
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         ' The flag makes a second Dispose call do nothing, so the saved cursor is put back at most
         ' once.

@@ -80,5 +80,12 @@ Partial Public Class DepRoleLinkOnly
     Private _hasChanges As Boolean
 #End Region
 
+    Friend Shared Function LoadResourceObject(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetOkButton(ByVal target As Object) As Object
+        Return DirectCast(target, DepRoleLinkOnly).OkButton
+    End Function
 End Class
 End Namespace

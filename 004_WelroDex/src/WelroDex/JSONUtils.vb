@@ -55,5 +55,12 @@ Namespace WelroDex
             End Try
             Return result
         End Function
+
+        ''' <summary>
+        ''' A date as JSON date text (ISO 8601 without zone), e.g. 2024-03-01T00:00:00.
+        ''' </summary>
+        Public Function JS_DateStr(ByVal Value As Date) As String
+            Return Value.ToString("yyyy-MM-dd\THH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+        End Function
     End Module
 End Namespace

@@ -19,6 +19,13 @@ Public Class NewTitleBar
 
     End Enum
 
+    ''' <summary>
+    ''' The designer's constructor: takes the rebrand colours when rebranding is on.
+    ''' </summary>
+    Public Sub New()
+        Me.New(False)
+    End Sub
+
     Public Sub New(IgnoreRebrand As Boolean)
 
         ' This call is required by the designer.
@@ -757,6 +764,18 @@ Public Class NewTitleBar
         Private _borderWidth As Integer
         Private _borderHeight As Integer
         Private _cornerSize As Integer
+
+        ''' <summary>
+        ''' A resizable window takes drags on a border as wide as the system's sizing frame; one that
+        ''' is not has no border to drag.
+        ''' </summary>
+        Public Sub New(ByVal Resizable As Boolean)
+            If Resizable Then
+                _borderWidth = SystemInformation.FrameBorderSize.Width
+                _borderHeight = SystemInformation.FrameBorderSize.Height
+                _cornerSize = 2 * _borderWidth
+            End If
+        End Sub
 
         Public Enum DragState As Integer
             None = 0

@@ -20,5 +20,8 @@ Partial Public Class PayrollExporter
     ''' </summary>
     Public Event GetStaffFile As GetStaffFileEventHandler
 
+    Friend Shared Function WrapIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

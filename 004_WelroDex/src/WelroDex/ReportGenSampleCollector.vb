@@ -3,6 +3,26 @@ Public Class ReportGenSampleCollector
     Private pnlCurrentPanel As Windows.Forms.Panel
     Private blnFlag As Boolean
 
+    ''' <summary>
+    ''' A step of the report wizard: with no description it collects the report's dates; with one
+    ''' it shows the description on its welcome panel.
+    ''' </summary>
+    Public Sub New(ByVal Description As String)
+        InitializeComponent()
+        pnlDates.Visible = False
+        pnlVariance.Visible = False
+        pnlSites.Visible = False
+        pnlWelcome.Visible = False
+        If String.IsNullOrEmpty(Description) Then
+            pnlCurrentPanel = pnlDates
+        Else
+            Me.Text = Description
+            lblwelcome.Text = Description
+            DoWelcome()
+            pnlCurrentPanel = pnlWelcome
+        End If
+    End Sub
+
     Public Sub DoWelcome()
         pnlWelcome.Size = New Size(400, 200)
         lblwelcome.AutoSize = False

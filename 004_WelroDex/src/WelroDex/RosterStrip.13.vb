@@ -16,7 +16,7 @@ Partial Public Class RosterStrip
             If AppSettings.ControlHelpers.CaptureInProgress Then
                 RaiseEvent Refer_MouseMove(sender, e)
             End If
-            If mAction.MAction = ActionState.ButtonState.None Then
+            If mAction.State = ActionState.ButtonState.None Then
                 Me.Cursor = Windows.Forms.Cursors.Default
                 Dim iMobileClock As Integer = PointIsOverMobileClockIndex(e.X, e.Y)
                 If iMobileClock <> -1 OrElse iClock <> -1 Then
@@ -88,7 +88,7 @@ Partial Public Class RosterStrip
         End If
 
         'DETERMINE WHAT TO DO WITH THE MOUSE
-        Select Case mAction.MAction
+        Select Case mAction.State
             Case ActionState.ButtonState.None
                 'FIRSTLY: CHANGE THE MOUSEPOINTER ICON TO BE APPROPRIATE
                 If PointIsOverSplitHandle(e.X) Then
@@ -197,8 +197,8 @@ Partial Public Class RosterStrip
                     ' Holding Ctrl switches to fine resizing once. The anchor X and the base time
                     ' are recorded at that moment.
                     If My.Computer.Keyboard.CtrlKeyDown Then
-                        If mAction.MAction = ActionState.ButtonState.ResizeSplit Then
-                            mAction.MAction = ActionState.ButtonState.MicroResizeSplit
+                        If mAction.State = ActionState.ButtonState.ResizeSplit Then
+                            mAction.State = ActionState.ButtonState.MicroResizeSplit
                             mAction.Index = e.X
                             ' The base time is the split's end when Previous is non-zero,
                             ' otherwise its start.
@@ -209,7 +209,7 @@ Partial Public Class RosterStrip
                             End If
                         End If
                         MicroResizeSplit(e.X)
-                    ElseIf mAction.MAction = ActionState.ButtonState.MicroResizeSplit Then
+                    ElseIf mAction.State = ActionState.ButtonState.MicroResizeSplit Then
                         MicroResizeSplit(e.X)
                     Else
                         ResizeSplit(e.X)

@@ -92,7 +92,7 @@ Partial Public Class RosterStrip : Inherits UserControl
 		NewSplit.Span = New clPeriod(StartTime, EndTime)
 
 		' The button-down state with SPLIT_SIZING lets the drag that follows resize the new split.
-		mAction.Button = ActionState.ButtonState.BUTTON_DOWN
+		mAction.State = ActionState.ButtonState.BUTTON_DOWN
 		mAction.Index = BlockClicked
 		mAction.Previous = ActionMode.SPLIT_SIZING
 

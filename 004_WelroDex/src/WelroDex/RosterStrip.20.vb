@@ -149,7 +149,34 @@ Partial Public Class RosterStrip
         ''' </summary>
         Public SelectedIndex As Integer = -1
         Public [Next] As ActionMode
+
+        ''' <summary>
+        ''' What the mouse button is doing. None and NULL are no action; BUTTON_DOWN on a new split
+        ''' is sizing it.
+        ''' </summary>
+        Public Enum ButtonState
+            None = 0
+            NULL = 0
+            SizeSplit = 1
+            BUTTON_DOWN = 1
+            MoveSplit = 2
+            ResizeSplit = 3
+            DivideSplit = 4
+            MicroResizeSplit = 5
+        End Enum
     End Class
+
+    ''' <summary>
+    ''' Which edge moves: the start (moveAtLeft, Create) or the end (moveAtRight, Resize, and a new
+    ''' split being sized).
+    ''' </summary>
+    Private Enum ActionMode
+        moveAtLeft = 0
+        Create = 0
+        moveAtRight = 1
+        Resize = 1
+        SPLIT_SIZING = 1
+    End Enum
 
 #End Region
 

@@ -85,7 +85,7 @@ Partial Public Class RosterStrip
         mDayPHParts = Clone(Of List(Of clPeriod))(DayPHParts)
 
         ' Splits is rebuilt below, so any selected index would point at the wrong split.
-        mAction.Action = ActionState.ButtonState.None
+        mAction.State = ActionState.ButtonState.None
         mAction.SelectedIndex = -1
 
         Dim LockedSplits As New List(Of SplitInfo)
@@ -146,7 +146,7 @@ Partial Public Class RosterStrip
 
         mnuRightClick.ResumeLayout()
 
-        mAction.Action = ActionState.ButtonState.None
+        mAction.State = ActionState.ButtonState.None
         Splits = New List(Of SplitInfo)
 
         Me.mcolNormText = NormalTextColour
@@ -178,7 +178,7 @@ Partial Public Class RosterStrip
         mInit.EndMinute = MinimumSplitMins
         mInit.FirstIndex = MinimumMinutesBetweenSplits
 
-        mAction.Action = ActionState.ButtonState.None
+        mAction.State = ActionState.ButtonState.None
         Splits = New List(Of SplitInfo)
 
         Me.mcolNormText = NormalTextColour

@@ -76,6 +76,45 @@ Partial Public Class RosterStrip
     Public mbRosterByEmployeeView As Boolean
 
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function ContainsText(ByVal text As Object, ByVal search As Object) As Boolean
+        Return Global.WelroDex.clsSiteFiles.ContainsText(text, search)
+    End Function
+
+    Friend Shared Function GetControlHeight(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlHeight(control)
+    End Function
+
+    Friend Shared Function GetLoggedInUserIndex(ByVal access As Object) As Integer
+        Return Global.CompilerShims.RosterHelpers.GetLoggedInUserIndex(access)
+    End Function
+
+    Friend Shared Function GetBoundaryWidth(ByVal target As Object) As Integer
+        Return DirectCast(target, clBlocks.Boundary).Width
+    End Function
+
+    Friend Shared Function GetFontFamily(ByVal target As Object) As Object
+        Return DirectCast(target, Font).FontFamily
+    End Function
+
+    Friend Shared Function GetSplitInfoCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of SplitInfo)).Count
+    End Function
+
+    Friend Shared Function GetTipMain(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStrip).tipMain
+    End Function
+
+    Friend Shared Sub SetStringAlignment(ByVal target As Object, ByVal value As StringAlignment)
+        DirectCast(target, StringFormat).Alignment = value
+    End Sub
 End Class
 
 End Namespace

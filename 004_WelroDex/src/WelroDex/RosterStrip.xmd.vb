@@ -4,7 +4,7 @@ Partial Public Class RosterStrip
 
     Friend Sub RosterStrip_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         RaiseEvent Refer_MouseUp(sender, e)
-        If mAction.ClickType <> ActionState.ButtonState.NULL Then
+        If mAction.State <> ActionState.ButtonState.NULL Then
             If mAction.BreakMinutes > -1 Then
                 If Splits(mAction.BreakMinutes).RoleIndex > -1 Then
                     ' A role that fails the PH rule for the released split's span is cleared to -1
@@ -49,11 +49,11 @@ Partial Public Class RosterStrip
         End If
         If e.Button = MouseButtons.Left Then
             ' A backup is raised only for a left release that ended an action.
-            If mAction.ClickType <> ActionState.ButtonState.NULL Then RaiseEvent BackupRosterStrip(Me, Nothing)
+            If mAction.State <> ActionState.ButtonState.NULL Then RaiseEvent BackupRosterStrip(Me, Nothing)
         End If
         ' The state is reset after every release so that the next release does not repeat the
         ' checks.
-        mAction.ClickType = ActionState.ButtonState.NULL
+        mAction.State = ActionState.ButtonState.NULL
     End Sub
 
     Private Sub tsmiRole_Click(ByVal sender As Object, ByVal e As System.EventArgs)

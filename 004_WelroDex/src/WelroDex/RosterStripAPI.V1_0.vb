@@ -96,7 +96,7 @@ Partial Public Class RosterStripAPIv1_0
 
         ' Add any initialization after the InitializeComponent() call.
         mbIsAltRow = IsAltRow
-        mInit.DefaultLen = DefaultSplitMins
+        mInit.TeamIndex = DefaultSplitMins
         Me.ReadOnlySplit = ReadOnlySplit
         Me.ReadOnlySplitText = ReadOnlySplitText
         Me.mbRosterByEmployeeView = RosterByEmployeeView
@@ -109,12 +109,12 @@ Partial Public Class RosterStripAPIv1_0
         tsmiInsertRow.Visible = ShowInsertRow
         tsmiCopyAcross.Visible = ShowCopyAcross
 
-        mInit.ShowAction = ShowAction
+        mInit.IsLocked = ShowAction
 
-        mInit.DefaultLen = DefaultSplitMins
+        mInit.TeamIndex = DefaultSplitMins
 
         'if data admin application true then these settings should be hidden
-        mInit.ShowUntilCloseAndRequired = ShowUntilCloseAndRequired
+        mInit.IsDirty = ShowUntilCloseAndRequired
         tssUntil.Visible = ShowUntilCloseAndRequired
         tsmiUntilTime.Visible = ShowUntilCloseAndRequired
         tsmiUntilClose.Visible = ShowUntilCloseAndRequired
@@ -197,12 +197,12 @@ Partial Public Class RosterStripAPIv1_0
         tsmiInsertRow.Visible = ShowInsertRow
         tsmiCopyAcross.Visible = ShowCopyAcross
 
-        mInit.ShowAction = ShowAction
+        mInit.IsLocked = ShowAction
 
-        mInit.DefaultLen = DefaultSplitMins
+        mInit.TeamIndex = DefaultSplitMins
 
         'if data admin application true then these settings should be hidden
-        mInit.ShowUntilCloseAndRequired = ShowUntilCloseAndRequired
+        mInit.IsDirty = ShowUntilCloseAndRequired
         tssUntil.Visible = ShowUntilCloseAndRequired
         tsmiUntilTime.Visible = ShowUntilCloseAndRequired
         tsmiUntilClose.Visible = ShowUntilCloseAndRequired

@@ -99,7 +99,10 @@ Partial Public Class RosterStripAPIv2_0
     Private mcbReadLastInsertIntoMinutes As Func(Of Integer)
     Private mcbSaveLastInsertIntoMinutes As Action(Of Integer)
 
+    ' Repeats mbForceRoleSelect of RosterStripAPIv2_0.5.vb (line 9), the copy that is built.
+#If False Then
     Private mbForceRoleSelect As Boolean
+#End If
     Private mFixedPrevDay As Object                           'Always the PrevDay rect
     Private mFixedNextDay As Object                           'Always the NextDay rect
     Private mDayPHParts As List(Of PHPart)
@@ -262,5 +265,16 @@ Partial Public Class RosterStripAPIv2_0
 
     End Function
 
+    Friend Shared Function GetTypeHandleFromToken(ByVal token As Integer) As RuntimeTypeHandle
+        Return Global.Generated.ModuleTokenResolver.GetTypeHandleByToken(token)
+    End Function
+
+    Friend Shared Function LookupResourceObject(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ResolveTypeFromHandle(ByVal handle As RuntimeTypeHandle) As System.Type
+        Return Global.Availability.Dialogs.AvailabilityForm.ResolveTypeFromHandle(handle)
+    End Function
 End Class
 End Namespace

@@ -54,7 +54,7 @@ Namespace WelroDex
 						End If
 
 						If bAccess Then
-							mAction.SplitIndex = iSplit
+							mAction.StartIndex = iSplit
 							SetItemText(tsmiClear, GetResourceString(32270))
 							GetClearMenuItem(Me).Visible = True
 							SetItemVisible(GetInsertIntoShiftMenuItem(Me), True)
@@ -67,7 +67,7 @@ Namespace WelroDex
 							Next
 						End If
 					Else
-						If mInit.CanEnterShift Then
+						If mInit.IsLocked Then
 							SetItemText(tsmiClear, msActionText)
 							GetClearMenuItem(Me).Visible = True
 						Else
@@ -137,7 +137,7 @@ Namespace WelroDex
 						' Only a linked resize records StartX here. A plain resize keeps the
 						' earlier mAction values.
 						mAction.Kind = RosterAction.ActionKind.ResizeLinked
-						mAction.StartX = e.X
+						mAction.Offset = e.X
 					Else
 						mAction.Kind = RosterAction.ActionKind.Resize
 					End If
@@ -179,8 +179,8 @@ Namespace WelroDex
 				' A move records which split is being moved and the x position where the drag
 				' started.
 				mAction.Kind = RosterAction.ActionKind.Move
-				mAction.SplitIndex = iLeftSplit
-				mAction.StartX = e.X
+				mAction.StartIndex = iLeftSplit
+				mAction.Offset = e.X
 				Return
 			ElseIf mouse <> MouseButtons.Right Then
 				Return
@@ -200,12 +200,12 @@ Namespace WelroDex
 			Else
 				Dim iRightSplit As Integer = SplitContaining(GetMouseX(e))
 				If iRightSplit >= 0 AndAlso GetSplitGroupCount(ShiftRef.Splits) > 0 Then
-					mAction.SplitIndex = iRightSplit
+					mAction.StartIndex = iRightSplit
 					SetItemText(GetClearMenuItem(Me), GetResourceString(32270))
 					SetItemVisible(tsmiClear, True)
 					GetInsertIntoShiftMenuItem(Me).Visible = True
 				Else
-					If mInit.CanEnterShift Then
+					If mInit.IsLocked Then
 						SetItemText(GetClearMenuItem(Me), msActionText)
 						GetClearMenuItem(Me).Visible = True
 					Else
@@ -224,11 +224,11 @@ Namespace WelroDex
 						' With several splits and none under the cursor, visibility keeps whatever
 						' the last opening left.
 						If SplitCount = 1 Then
-							bRole = RoleMeetsPHRule(iRole, GetSpan(0, mInit.DayOffset))
+							bRole = RoleMeetsPHRule(iRole, GetSpan(0, mInit.ShiftDate))
 							If Not mbRoleVisible(iRole) Then bRole = False
 							SetItemVisible(GetToolStripItemAt(GetToolStripItems(GetRightClickMenu(Me)), iRoleItem), bRole)
 						ElseIf iRightSplit >= 0 Then
-							bRole = RoleMeetsPHRule(iRole, GetSpan(iRightSplit, mInit.DayOffset))
+							bRole = RoleMeetsPHRule(iRole, GetSpan(iRightSplit, mInit.ShiftDate))
 							If Not mbRoleVisible(iRole) Then bRole = False
 							SetItemVisible(GetToolStripItemAt(GetRightClickMenu(Me).Items, iRoleItem), bRole)
 						End If
@@ -245,11 +245,11 @@ Namespace WelroDex
 								Dim iGroupRole As Integer = CInt(GetToolStripItemAt(GetDropDownItems(groupMenu), iGroupItem).Tag)
 								Dim bGroupRole As Boolean = True
 								If SplitCount = 1 Then
-									bGroupRole = RoleMeetsPHRule(iGroupRole, GetSpan(0, mInit.DayOffset))
+									bGroupRole = RoleMeetsPHRule(iGroupRole, GetSpan(0, mInit.ShiftDate))
 									If Not mbRoleVisible(iGroupRole) Then bGroupRole = False
 									GetDropDownItems(groupMenu)(iGroupItem).Visible = bGroupRole
 								ElseIf iRightSplit >= 0 Then
-									bGroupRole = RoleMeetsPHRule(iGroupRole, GetSpan(iRightSplit, mInit.DayOffset))
+									bGroupRole = RoleMeetsPHRule(iGroupRole, GetSpan(iRightSplit, mInit.ShiftDate))
 									If Not mbRoleVisible(iGroupRole) Then bGroupRole = False
 									SetItemVisible(GetToolStripItemAt(GetDropDownItems(groupMenu), iGroupItem), bGroupRole)
 								End If

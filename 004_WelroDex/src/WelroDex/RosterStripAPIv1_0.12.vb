@@ -96,7 +96,7 @@ Partial Public Class RosterStripAPIv1_0
          Case RosterAction.ActionKind.Idle
             If PointIsOverSplitHandle(e.X) Then
                ' Check Lock status of specified Split
-               If IsLocked(ShiftRef.Splits.Item(mAction.SplitIndex)) Then
+               If IsLocked(ShiftRef.Splits.Item(mAction.StartIndex)) Then
                   If String.IsNullOrEmpty(tipMain.GetToolTip(Me)) Then
                      tipMain.SetToolTip(Me, CStr(GetResourceString(303754)))
                   End If
@@ -190,7 +190,7 @@ Partial Public Class RosterStripAPIv1_0
             End If
 
          Case RosterAction.ActionKind.Resize, RosterAction.ActionKind.MicroResize 'moving a split to change start or end time (resize)
-            If IsLocked(ShiftRef.Splits.Item(mAction.SplitIndex)) Then
+            If IsLocked(ShiftRef.Splits.Item(mAction.StartIndex)) Then
                If String.IsNullOrEmpty(tipMain.GetToolTip(Me)) Then
                   tipMain.SetToolTip(Me, CStr(GetResourceString(303754)))
                End If
@@ -203,12 +203,12 @@ Partial Public Class RosterStripAPIv1_0
                If My.Computer.Keyboard.CtrlKeyDown Then
                   If mAction.Kind = RosterAction.ActionKind.Resize Then
                      mAction.Kind = RosterAction.ActionKind.MicroResize
-                     mAction.StartX = e.X
-                     sspan = GetSpan(mAction.SplitIndex, mInit.UseActualTimes)
-                     If mAction.ResizeEdge = 0 Then
-                        mAction.OriginalTime = sspan.StartTime
+                     mAction.Offset = e.X
+                     sspan = GetSpan(mAction.StartIndex, mInit.ShiftDate)
+                     If mAction.Mode = 0 Then
+                        mAction.Time = sspan.StartTime
                      Else
-                        mAction.OriginalTime = sspan.EndTime
+                        mAction.Time = sspan.EndTime
                      End If
                   End If
                   Call MicroResizeSplit(e.X)

@@ -99,12 +99,12 @@ Partial Public Class RosterStripAPIv1_0
             ' public-holiday rule for the split's new span.
             If mAction.Kind <> RosterAction.ActionKind.None Then
 
-                If mAction.MovingSplit > -1 Then
+                If mAction.StartIndex > -1 Then
 
-                    If Me(mAction.MovingSplit) <> -1 Then
+                    If Me(mAction.StartIndex) <> -1 Then
 
-                        If RoleMeetsPHRule(Me(mAction.MovingSplit), Me.GetSpan(mAction.MovingSplit, mInit.SSplitEndDate)) = False Then
-                            ShiftRef.Splits(mAction.MovingSplit).Role = ""
+                        If RoleMeetsPHRule(Me(mAction.StartIndex), Me.GetSpan(mAction.StartIndex, mInit.ShiftDate)) = False Then
+                            ShiftRef.Splits(mAction.StartIndex).Role = ""
                             Me.Invalidate()
                         End If
 
@@ -117,7 +117,7 @@ Partial Public Class RosterStripAPIv1_0
             ' This applies only with two or more splits, and never when the first split was moved.
             If ShiftRef.Splits.Count - 1 > 0 Then
 
-                If mAction.MovingSplit > 0 Then
+                If mAction.StartIndex > 0 Then
 
                     SpanIndex = Me.SplitContaining(e.X)
 
@@ -126,7 +126,7 @@ Partial Public Class RosterStripAPIv1_0
                         ' If this split starts within the break differential of the previous
                         ' split's end, the previous split's end type moves here and the previous
                         ' split becomes NORMAL.
-                        If CompareTimes(Me.GetSpan(SpanIndex, mInit.SSplitEndDate).StartTime, Me.GetSpan(SpanIndex - 1, mInit.SSplitEndDate).EndTime) <= GetSplitBreakDifferential(_comodFiles.GarviDex) Then
+                        If CompareTimes(Me.GetSpan(SpanIndex, mInit.ShiftDate).StartTime, Me.GetSpan(SpanIndex - 1, mInit.ShiftDate).EndTime) <= GetSplitBreakDifferential(_comodFiles.GarviDex) Then
 
                             If ShiftRef.Splits(SpanIndex - 1).EndShiftType <> 0 Then
 
@@ -233,7 +233,7 @@ Partial Public Class RosterStripAPIv1_0
                 If Me.ShiftRef.Splits.Count = 1 Then
                     Me.DeptIndex(0) = CInt(s(1))
                 Else
-                    Me.DeptIndex(mAction.MovingSplit) = CInt(s(1))
+                    Me.DeptIndex(mAction.StartIndex) = CInt(s(1))
                 End If
 
             End If
@@ -245,9 +245,9 @@ Partial Public Class RosterStripAPIv1_0
                 ' the events are still raised.
                 Me(0) = CInt(tsmi.Tag)
 
-            ElseIf Not IsLocked(Me.ShiftRef.Splits(mAction.MovingSplit)) Then
+            ElseIf Not IsLocked(Me.ShiftRef.Splits(mAction.StartIndex)) Then
 
-                Me(mAction.MovingSplit) = CInt(tsmi.Tag)
+                Me(mAction.StartIndex) = CInt(tsmi.Tag)
 
             End If
 
@@ -290,16 +290,16 @@ Partial Public Class RosterStripAPIv1_0
 
                 Else
 
-                    sDept = GetDeptName(Me.DeptIndex(mAction.MovingSplit))
+                    sDept = GetDeptName(Me.DeptIndex(mAction.StartIndex))
 
                     If _comodFiles.Access.RestrictDepartments = False OrElse _
                        _comodFiles.Access.IsSystemEngineer OrElse _
                        _comodFiles.Access.Users(GetLoggedInUserIndex(_comodFiles.Access)).AccessibleDepartments.Count = 0 OrElse _
                        _comodFiles.Access.Users(GetLoggedInUserIndex(_comodFiles.Access)).AccessibleDepartments.Contains(sDept) Then
-                        Me.DeptIndex(mAction.MovingSplit) = CInt(tsmi.Tag)
+                        Me.DeptIndex(mAction.StartIndex) = CInt(tsmi.Tag)
                     End If
 
-                    If Me.PersistRoleOnDeptSelect = False Then Me(mAction.MovingSplit) = -1
+                    If Me.PersistRoleOnDeptSelect = False Then Me(mAction.StartIndex) = -1
 
                 End If
 

@@ -33,26 +33,26 @@ Partial Public Class RosterStripAPIv1_0
 
         'New split covers the block clicked
         NewSplitStartTime = New clTime(mBlocks(BlockClicked).Span.StartTime)
-        NewSplitEndTime = New clTime(mBlocks(BlockClicked).Span.StartTime + mInit.IntervalTime)
+        NewSplitEndTime = New clTime(mBlocks(BlockClicked).Span.StartTime + mInit.StartX)
 
         'If clicking at end of day, keep the new split inside the day
         If (NewSplitEndTime > mBlocks.EndTime) Then
             NewSplitEndTime = mBlocks.EndTime
             ' Moving the start back keeps the new split one full interval long when the clicked
             ' block runs past the end of the day.
-            NewSplitStartTime = mBlocks.EndTime - mInit.IntervalTime
+            NewSplitStartTime = mBlocks.EndTime - mInit.StartX
         End If
 
         'Do not create a split too close to an existing split
         If (Not ShiftRef Is Nothing) Then
             For i = 0 To ShiftRef.Splits.Count - 1
-                OldShiftsSpan = New clPeriod(mInit.DAY_ZERO, ShiftRef.Splits(i).StartTime, ShiftRef.Splits(i).EndTime)
+                OldShiftsSpan = New clPeriod(mInit.ShiftDate, ShiftRef.Splits(i).StartTime, ShiftRef.Splits(i).EndTime)
 
                 ' The two ranges are offset by one minute so a new split may start exactly
                 ' MinSplitGap after an existing split ends, or end exactly MinSplitGap before one
                 ' starts, but no closer.
-                StartClashSpan = New clPeriod(OldShiftsSpan.StartTime - mInit.MinSplitGap, OldShiftsSpan.EndTime + mInit.MinSplitGap - 1)
-                EndClashSpan = New clPeriod(OldShiftsSpan.StartTime - mInit.MinSplitGap + 1, OldShiftsSpan.EndTime + mInit.MinSplitGap)
+                StartClashSpan = New clPeriod(OldShiftsSpan.StartTime - mInit.RowIndex, OldShiftsSpan.EndTime + mInit.RowIndex - 1)
+                EndClashSpan = New clPeriod(OldShiftsSpan.StartTime - mInit.RowIndex + 1, OldShiftsSpan.EndTime + mInit.RowIndex)
 
                 If StartClashSpan.Contains(NewSplitStartTime, True) Then Exit Sub
                 If EndClashSpan.Contains(NewSplitEndTime, True) Then Exit Sub
@@ -62,10 +62,10 @@ Partial Public Class RosterStripAPIv1_0
         'New split must begin after the gap following the prior day's last split
         If (mFixedPrevDay.Splits.Count > 0) Then
             prevSplit = mFixedPrevDay.Splits(mFixedPrevDay.Splits.Count - 1)
-            fprevSpan = New clPeriod(mInit.DAY_ZERO, prevSplit.StartTime, prevSplit.EndTime)
+            fprevSpan = New clPeriod(mInit.ShiftDate, prevSplit.StartTime, prevSplit.EndTime)
 
-            If (NewSplitStartTime < fprevSpan.EndTime + mInit.MinSplitGap) Then
-                NewSplitStartTime = fprevSpan.EndTime + mInit.MinSplitGap
+            If (NewSplitStartTime < fprevSpan.EndTime + mInit.RowIndex) Then
+                NewSplitStartTime = fprevSpan.EndTime + mInit.RowIndex
             End If
             prevSplit = Nothing
         End If
@@ -73,10 +73,10 @@ Partial Public Class RosterStripAPIv1_0
         'New split must end before the gap preceding the next day's first split
         If (mFixedNextDay.Splits.Count > 0) Then
             nextSplit = mFixedNextDay.Splits(0)
-            fnextSpan = New clPeriod(mInit.DAY_ZERO, nextSplit.StartTime, nextSplit.EndTime)
+            fnextSpan = New clPeriod(mInit.ShiftDate, nextSplit.StartTime, nextSplit.EndTime)
 
-            If (NewSplitEndTime > fnextSpan.StartTime - mInit.MinSplitGap) Then
-                NewSplitEndTime = fnextSpan.StartTime - mInit.MinSplitGap
+            If (NewSplitEndTime > fnextSpan.StartTime - mInit.RowIndex) Then
+                NewSplitEndTime = fnextSpan.StartTime - mInit.RowIndex
             End If
             nextSplit = Nothing
         End If
@@ -86,13 +86,13 @@ Partial Public Class RosterStripAPIv1_0
 
         'Create New Split
         NewSplit = New SolriNia.Core.Split
-        NewSplit.StartTime = NewSplitStartTime.ToDate(mInit.DAY_ZERO, False)
-        NewSplit.EndTime = NewSplitEndTime.ToDate(mInit.DAY_ZERO, False)
+        NewSplit.StartTime = NewSplitStartTime.ToDate(mInit.ShiftDate, False)
+        NewSplit.EndTime = NewSplitEndTime.ToDate(mInit.ShiftDate, False)
 
         ' The action is set up as sizing from the clicked block, so later mouse moves stretch the
         ' new split through SizeSplit.
         mAction.Kind = RosterAction.ActionKind.NewSplit
-        mAction.Origin = BlockClicked
+        mAction.Offset = BlockClicked
         mAction.Mode = DragMode.Sizing
 
         'Ask for a shift to hold the split if there is none
@@ -127,8 +127,8 @@ Partial Public Class RosterStripAPIv1_0
         'Find the new split after sorting
         For i = 0 To Me.ShiftRef.Splits.Count - 1
             ' Sorting can change the new split's index, so it is found again by its start time.
-            If (GetSpan(i, mInit.DAY_ZERO).StartTime = NewSplitStartTime) Then
-                mAction.SplitIndex = i
+            If (GetSpan(i, mInit.ShiftDate).StartTime = NewSplitStartTime) Then
+                mAction.StartIndex = i
                 Exit For
             End If
         Next
@@ -150,24 +150,24 @@ Partial Public Class RosterStripAPIv1_0
 
         ' Dragging left of the block where sizing began is ignored, so a split can only grow or
         ' shrink from its start.
-        If (CurrentBlock < mAction.Origin) Then
+        If (CurrentBlock < mAction.Offset) Then
             Exit Sub
         End If
 
         ' The span runs from the start of the origin block to the end of the current block. With
         ' 15 minute blocks at 09:00 and 10:00 this gives 09:00 to 10:15.
-        tmpSplitTimes = New clPeriod(mBlocks.Item(mAction.Origin).Span)
+        tmpSplitTimes = New clPeriod(mBlocks.Item(mAction.Offset).Span)
         tmpSplitTimes.EndTime = mBlocks.Item(CurrentBlock).Span.EndTime
 
         'Evaluate Span Constraints
         tmpSplitTimes = MaxSpanSize(tmpSplitTimes, False)
 
-        If (tmpSplitTimes <> GetSpan(mAction.SplitIndex, mInit.DAY_ZERO)) Then
+        If (tmpSplitTimes <> GetSpan(mAction.StartIndex, mInit.ShiftDate)) Then
 
             ' Sizes shorter than one interval are not applied.
-            If (tmpSplitTimes.Minutes >= mInit.IntervalTime) Then
-                Me.ShiftRef.Splits.Item(mAction.SplitIndex).StartTime = tmpSplitTimes.StartTime.ToDate(mInit.DAY_ZERO, False)
-                Me.ShiftRef.Splits.Item(mAction.SplitIndex).EndTime = tmpSplitTimes.EndTime.ToDate(mInit.DAY_ZERO, False)
+            If (tmpSplitTimes.Minutes >= mInit.StartX) Then
+                Me.ShiftRef.Splits.Item(mAction.StartIndex).StartTime = tmpSplitTimes.StartTime.ToDate(mInit.ShiftDate, False)
+                Me.ShiftRef.Splits.Item(mAction.StartIndex).EndTime = tmpSplitTimes.EndTime.ToDate(mInit.ShiftDate, False)
 
                 Me.Refresh()
 
@@ -186,7 +186,7 @@ Partial Public Class RosterStripAPIv1_0
         Dim i As Integer
 
         'Calculate how far shifts must move
-        BlocksMove = CInt(Fix((X - mAction.Origin) / mBlocks.IntervalWidth))
+        BlocksMove = CInt(Fix((X - mAction.Offset) / mBlocks.IntervalWidth))
 
         Select Case (BlocksMove)
 
@@ -194,12 +194,12 @@ Partial Public Class RosterStripAPIv1_0
                 Exit Sub
 
             ' Moving right tests the last split and moving left tests the first, because
-            ' MaxBlocksMove checks only the split at mAction.SplitIndex against the day edges.
+            ' MaxBlocksMove checks only the split at mAction.StartIndex against the day edges.
             Case Is > 0 'Move to the right
-                mAction.SplitIndex = Me.SplitCount - 1
+                mAction.StartIndex = Me.SplitCount - 1
 
             Case Is < 0 'Move To the left
-                mAction.SplitIndex = 0
+                mAction.StartIndex = 0
 
         End Select
 
@@ -208,7 +208,7 @@ Partial Public Class RosterStripAPIv1_0
 
         ' Origin advances only by the blocks actually allowed, so the rest of the drag still
         ' counts on the next mouse move.
-        mAction.Origin += mBlocks.IntervalWidth * BlocksMoveAbsolute
+        mAction.Offset += mBlocks.IntervalWidth * BlocksMoveAbsolute
         ShiftMoved = False
 
         Dim LastIntervalIndex As Integer
@@ -218,13 +218,13 @@ Partial Public Class RosterStripAPIv1_0
             'Do not move splits that are locked
             If (Not IsLocked(Me.ShiftRef.Splits(i))) Then
 
-                OldShiftTimes = GetSpan(i, mInit.DAY_ZERO)
+                OldShiftTimes = GetSpan(i, mInit.ShiftDate)
                 ' Adding minutes moves both the start and the end of the period.
-                ShiftTimes = OldShiftTimes + (BlocksMoveAbsolute * mInit.IntervalMinutes)
+                ShiftTimes = OldShiftTimes + (BlocksMoveAbsolute * mInit.StartX)
 
                 If (ShiftTimes <> OldShiftTimes) Then
-                    Me.ShiftRef.Splits(i).StartTime = ShiftTimes.StartTime.ToDate(mInit.DAY_ZERO, False)
-                    Me.ShiftRef.Splits(i).EndTime = ShiftTimes.EndTime.ToDate(mInit.DAY_ZERO, False)
+                    Me.ShiftRef.Splits(i).StartTime = ShiftTimes.StartTime.ToDate(mInit.ShiftDate, False)
+                    Me.ShiftRef.Splits(i).EndTime = ShiftTimes.EndTime.ToDate(mInit.ShiftDate, False)
                     ShiftMoved = True
                 End If
 
@@ -246,25 +246,25 @@ Partial Public Class RosterStripAPIv1_0
         Dim oldSplitTimes As clPeriod, splitTimes As clPeriod
 
         'Calculate how far split must move
-        BlocksMove = CInt(Fix((X - mAction.Origin) / mBlocks.IntervalWidth))
+        BlocksMove = CInt(Fix((X - mAction.Offset) / mBlocks.IntervalWidth))
 
         If (BlocksMove = 0) Then Exit Sub
 
         'Initiate move test
         BlocksMoveAbsolute = MaxBlocksMove(BlocksMove)
 
-        oldSplitTimes = GetSpan(mAction.SplitIndex, mInit.DAY_ZERO)
-        splitTimes = oldSplitTimes + (BlocksMoveAbsolute * mInit.IntervalMinutes)
+        oldSplitTimes = GetSpan(mAction.StartIndex, mInit.ShiftDate)
+        splitTimes = oldSplitTimes + (BlocksMoveAbsolute * mInit.StartX)
 
         ' Origin moves even when the split is locked.
-        mAction.Origin += mBlocks.IntervalWidth * BlocksMoveAbsolute
+        mAction.Offset += mBlocks.IntervalWidth * BlocksMoveAbsolute
 
         'Locked splits are not moved
-        If (Not IsLocked(Me.ShiftRef.Splits(mAction.SplitIndex))) Then
+        If (Not IsLocked(Me.ShiftRef.Splits(mAction.StartIndex))) Then
 
             If (splitTimes <> oldSplitTimes) Then
-                Me.ShiftRef.Splits.Item(mAction.SplitIndex).StartTime = splitTimes.StartTime.ToDate(mInit.DAY_ZERO, False)
-                Me.ShiftRef.Splits.Item(mAction.SplitIndex).EndTime = splitTimes.EndTime.ToDate(mInit.DAY_ZERO, False)
+                Me.ShiftRef.Splits.Item(mAction.StartIndex).StartTime = splitTimes.StartTime.ToDate(mInit.ShiftDate, False)
+                Me.ShiftRef.Splits.Item(mAction.StartIndex).EndTime = splitTimes.EndTime.ToDate(mInit.ShiftDate, False)
 
                 Me.Refresh()
 
@@ -335,7 +335,7 @@ Partial Public Class RosterStripAPIv1_0
 
         BlocksMove = TryMove
         'Set shift times based on split indicated in the action
-        ShiftTimes = GetSpan(mAction.SplitIndex, mInit.DAY_ZERO)
+        ShiftTimes = GetSpan(mAction.StartIndex, mInit.ShiftDate)
 
         ' A zero move is treated as moving right.
         If (TryMove >= 0) Then 'Moving Right
@@ -347,17 +347,17 @@ Partial Public Class RosterStripAPIv1_0
         ' Only one limit is applied: a move that would end past the day is cut back, otherwise a
         ' move that would start before the day is cut forward. With an end 4 intervals before
         ' mBlocks.EndTime and BlocksMove 6, BlocksMove becomes 4.
-        If ((ShiftTimes.EndTime + (BlocksMove * mInit.IntervalMinutes)) > mBlocks.EndTime) Then
+        If ((ShiftTimes.EndTime + (BlocksMove * mInit.StartX)) > mBlocks.EndTime) Then
 
             'Time move not allowed if finishing later than allowed
             Do
                 BlocksMove -= 1
-            Loop While ((ShiftTimes.EndTime + (BlocksMove * mInit.IntervalMinutes)) > mBlocks.EndTime)
+            Loop While ((ShiftTimes.EndTime + (BlocksMove * mInit.StartX)) > mBlocks.EndTime)
 
         Else
 
             'Time move not allowed if starting earlier than allowed
-            Do While ((ShiftTimes.StartTime + (BlocksMove * mInit.IntervalMinutes)) < mBlocks.StartTime)
+            Do While ((ShiftTimes.StartTime + (BlocksMove * mInit.StartX)) < mBlocks.StartTime)
                 BlocksMove += 1
             Loop
 

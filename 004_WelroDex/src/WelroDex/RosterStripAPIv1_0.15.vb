@@ -32,12 +32,12 @@ Partial Public Class RosterStripAPIv1_0
 
         result = TryMove
 
-        movedBlock = GetSpan(mAction.StartSplit, mInit.BaseDate)
+        movedBlock = GetSpan(mAction.StartIndex, mInit.ShiftDate)
 
         'to fit on the left, it must not overlap an earlier split
         For n = 0 To ShiftRef.Splits.Count - 1
-            If n <> mAction.StartSplit Then
-                blockOnLeft = GetSpan(n, mInit.BaseDate)
+            If n <> mAction.StartIndex Then
+                blockOnLeft = GetSpan(n, mInit.ShiftDate)
 
                 ' Only splits ending at or before the moved split's start can block it;
                 ' overlapping ones are ignored.
@@ -45,8 +45,8 @@ Partial Public Class RosterStripAPIv1_0
                     ' Counts whole steps in the gap, minus one, plus one more if the remainder
                     ' reaches StepTolerance. A gap of 50 with StepMinutes 15 and StepTolerance 5
                     ' gives 3 - 1 + 1 = 3 steps.
-                    m = CInt(Math.Truncate((movedBlock.StartTime - blockOnLeft.EndTime) / mInit.StepMinutes) - 1)
-                    If (movedBlock.StartTime - blockOnLeft.EndTime) Mod mInit.StepMinutes >= mInit.StepTolerance Then
+                    m = CInt(Math.Truncate((movedBlock.StartTime - blockOnLeft.EndTime) / mInit.StartX) - 1)
+                    If (movedBlock.StartTime - blockOnLeft.EndTime) Mod mInit.StartX >= mInit.RowIndex Then
                         m += 1
                     End If
 
@@ -61,11 +61,11 @@ Partial Public Class RosterStripAPIv1_0
         If mFixedPrevDay.Splits.Count > 0 Then
             s = mFixedPrevDay.Splits(mFixedPrevDay.Splits.Count - 1)
 
-            prevDayPeriod = New clPeriod(mInit.BaseDate, s.StartTime, s.EndTime)
+            prevDayPeriod = New clPeriod(mInit.ShiftDate, s.StartTime, s.EndTime)
 
             If prevDayPeriod.EndTime <= movedBlock.StartTime Then
-                prevDayMove = CInt(Math.Truncate((movedBlock.StartTime - prevDayPeriod.EndTime) / mInit.StepMinutes) - 1)
-                If (movedBlock.StartTime - prevDayPeriod.EndTime) Mod mInit.StepMinutes >= mInit.StepTolerance Then
+                prevDayMove = CInt(Math.Truncate((movedBlock.StartTime - prevDayPeriod.EndTime) / mInit.StartX) - 1)
+                If (movedBlock.StartTime - prevDayPeriod.EndTime) Mod mInit.StartX >= mInit.RowIndex Then
                     prevDayMove += 1
                 End If
 
@@ -99,16 +99,16 @@ Partial Public Class RosterStripAPIv1_0
 
         result = TryMove
 
-        movedBlock = GetSpan(mAction.StartSplit, mInit.BaseDate)
+        movedBlock = GetSpan(mAction.StartIndex, mInit.ShiftDate)
 
         'to fit on the right, it must not overlap a later split
         For n = 0 To ShiftRef.Splits.Count - 1
-            If n <> mAction.StartSplit Then
-                blockOnRight = GetSpan(n, mInit.BaseDate)
+            If n <> mAction.StartIndex Then
+                blockOnRight = GetSpan(n, mInit.ShiftDate)
 
                 If blockOnRight.StartTime >= movedBlock.EndTime Then
-                    m = CInt(Math.Truncate((blockOnRight.StartTime - movedBlock.EndTime) / mInit.StepMinutes) - 1)
-                    If (blockOnRight.StartTime - movedBlock.EndTime) Mod mInit.StepMinutes >= mInit.StepTolerance Then
+                    m = CInt(Math.Truncate((blockOnRight.StartTime - movedBlock.EndTime) / mInit.StartX) - 1)
+                    If (blockOnRight.StartTime - movedBlock.EndTime) Mod mInit.StartX >= mInit.RowIndex Then
                         m += 1
                     End If
 
@@ -123,11 +123,11 @@ Partial Public Class RosterStripAPIv1_0
         If mFixedNextDay.Splits.Count > 0 Then
             s = mFixedNextDay.Splits(0)
 
-            nextDayPeriod = New clPeriod(mInit.BaseDate, s.StartTime, s.EndTime)
+            nextDayPeriod = New clPeriod(mInit.ShiftDate, s.StartTime, s.EndTime)
 
             If nextDayPeriod.StartTime >= movedBlock.EndTime Then
-                nextDayMove = CInt(Math.Truncate((nextDayPeriod.StartTime - movedBlock.EndTime) / mInit.StepMinutes) - 1)
-                If (nextDayPeriod.StartTime - movedBlock.EndTime) Mod mInit.StepMinutes >= mInit.StepTolerance Then
+                nextDayMove = CInt(Math.Truncate((nextDayPeriod.StartTime - movedBlock.EndTime) / mInit.StartX) - 1)
+                If (nextDayPeriod.StartTime - movedBlock.EndTime) Mod mInit.StartX >= mInit.RowIndex Then
                     nextDayMove += 1
                 End If
 
@@ -153,7 +153,7 @@ Partial Public Class RosterStripAPIv1_0
         PointIsOverSplitHandle = False
 
         ' Cleared before any early exit so a stale adjacent split is never dragged along.
-        mAction.AdjacentSplit = -1
+        mAction.TargetIndex = -1
 
         If ShiftRef Is Nothing Then Exit Function
 
@@ -167,7 +167,7 @@ Partial Public Class RosterStripAPIv1_0
 
         For n = 0 To ShiftRef.Splits.Count - 1
 
-            Span = GetSpan(n, mInit.BaseDate)
+            Span = GetSpan(n, mInit.ShiftDate)
 
             Block = mBlocks.Map(Span)
 
@@ -177,7 +177,7 @@ Partial Public Class RosterStripAPIv1_0
 
             For other = 0 To ShiftRef.Splits.Count - 1
                 If other <> n Then
-                    OtherSplit = GetSpan(other, mInit.BaseDate)
+                    OtherSplit = GetSpan(other, mInit.ShiftDate)
 
                     If OtherSplit.EndTime = Span.StartTime Then
                         LeftLimit = Block.Left
@@ -191,9 +191,9 @@ Partial Public Class RosterStripAPIv1_0
 
             ' Start handle
             If X >= LeftLimit AndAlso X <= Block.Left + 8 Then
-                mAction.StartSplit = n
+                mAction.StartIndex = n
                 mAction.Mode = DragMode.MoveStart
-                mAction.BoundaryTime = Span.StartTime
+                mAction.Time = Span.StartTime
 
                 ' Finds the split that ends where this one starts, so both edges move together.
                 CheckForSplitWithEndAt(Span.StartTime)
@@ -204,9 +204,9 @@ Partial Public Class RosterStripAPIv1_0
 
             ' End handle
             If X <= RightLimit AndAlso X >= Block.Right - 8 Then
-                mAction.StartSplit = n
+                mAction.StartIndex = n
                 mAction.Mode = DragMode.MoveEnd
-                mAction.BoundaryTime = Span.EndTime
+                mAction.Time = Span.EndTime
 
                 CheckForSplitWithStartAt(Span.EndTime)
 
@@ -228,9 +228,9 @@ Partial Public Class RosterStripAPIv1_0
         For Split = 0 To ShiftRef.Splits.Count - 1
             If IsLocked(ShiftRef.Splits(Split)) = False Then
 
-                If GetSpan(Split, mInit.BaseDate).EndTime = EndTime Then
-                    mAction.AdjacentSplit = Split
-                    mAction.AdjacentMode = DragMode.MoveEnd
+                If GetSpan(Split, mInit.ShiftDate).EndTime = EndTime Then
+                    mAction.TargetIndex = Split
+                    mAction.PreviousMode = DragMode.MoveEnd
                     Exit Sub
                 End If
             End If
@@ -243,9 +243,9 @@ Partial Public Class RosterStripAPIv1_0
         For Split = 0 To ShiftRef.Splits.Count - 1
             If IsLocked(ShiftRef.Splits(Split)) = False Then
 
-                If GetSpan(Split, mInit.BaseDate).StartTime = StartTime Then
-                    mAction.AdjacentSplit = Split
-                    mAction.AdjacentMode = DragMode.MoveStart
+                If GetSpan(Split, mInit.ShiftDate).StartTime = StartTime Then
+                    mAction.TargetIndex = Split
+                    mAction.PreviousMode = DragMode.MoveStart
                     Exit Sub
                 End If
             End If
@@ -255,7 +255,7 @@ Partial Public Class RosterStripAPIv1_0
 
     Private Sub ResizeSplit(ByVal X As Integer)
 
-        Dim CurrentUnit As clPeriod = GetSpan(mAction.StartSplit, mInit.BaseDate)
+        Dim CurrentUnit As clPeriod = GetSpan(mAction.StartIndex, mInit.ShiftDate)
         Dim NewSpan As clPeriod = New clPeriod(CurrentUnit)
         Dim StartBlock As Integer
         Dim EndBlock As Integer
@@ -266,7 +266,7 @@ Partial Public Class RosterStripAPIv1_0
             If X < 0 Then
                 NewSpan.StartTime = mBlocks.StartTime
             ElseIf X > mBlocks.Right Then
-                NewSpan.StartTime = NewSpan.EndTime - mInit.MinSplitMinutes
+                NewSpan.StartTime = NewSpan.EndTime - mInit.EndX
             Else
                 StartBlock = BlockContaining(X)
                 ' BlockContaining returns -1 for no block. The start is then left unchanged.
@@ -275,8 +275,8 @@ Partial Public Class RosterStripAPIv1_0
                 End If
 
                 ' Too small, put it back
-                If NewSpan.Minutes < mInit.MinSplitMinutes Then
-                    NewSpan.StartTime = NewSpan.EndTime - mInit.MinSplitMinutes
+                If NewSpan.Minutes < mInit.EndX Then
+                    NewSpan.StartTime = NewSpan.EndTime - mInit.EndX
                 End If
             End If
 
@@ -285,7 +285,7 @@ Partial Public Class RosterStripAPIv1_0
             If X > mBlocks.Right Then
                 NewSpan.EndTime = mBlocks.EndTime
             ElseIf X < 0 Then
-                NewSpan.EndTime = NewSpan.StartTime + mInit.MinSplitMinutes
+                NewSpan.EndTime = NewSpan.StartTime + mInit.EndX
             Else
                 EndBlock = BlockContaining(X)
                 If EndBlock > -1 Then
@@ -293,8 +293,8 @@ Partial Public Class RosterStripAPIv1_0
                 End If
 
                 ' Too small, put it back
-                If NewSpan.Minutes < mInit.MinSplitMinutes Then
-                    NewSpan.EndTime = NewSpan.StartTime + mInit.MinSplitMinutes
+                If NewSpan.Minutes < mInit.EndX Then
+                    NewSpan.EndTime = NewSpan.StartTime + mInit.EndX
                 End If
             End If
 
@@ -306,15 +306,15 @@ Partial Public Class RosterStripAPIv1_0
         ' Splits are written, redrawn and SelectionChanged raised only when the span really
         ' changed.
         If NewSpan <> CurrentUnit Then
-            ShiftRef.Splits(mAction.StartSplit).StartTime = NewSpan.StartTime.ToDate(mInit.BaseDate, False)
-            ShiftRef.Splits(mAction.StartSplit).EndTime = NewSpan.EndTime.ToDate(mInit.BaseDate, False)
+            ShiftRef.Splits(mAction.StartIndex).StartTime = NewSpan.StartTime.ToDate(mInit.ShiftDate, False)
+            ShiftRef.Splits(mAction.StartIndex).EndTime = NewSpan.EndTime.ToDate(mInit.ShiftDate, False)
 
             ' Move the adjoining split along with it
-            If mAction.AdjacentSplit <> -1 Then
-                If mAction.AdjacentMode = DragMode.MoveStart Then
-                    ShiftRef.Splits(mAction.AdjacentSplit).StartTime = NewSpan.EndTime.ToDate(mInit.BaseDate, False)
+            If mAction.TargetIndex <> -1 Then
+                If mAction.PreviousMode = DragMode.MoveStart Then
+                    ShiftRef.Splits(mAction.TargetIndex).StartTime = NewSpan.EndTime.ToDate(mInit.ShiftDate, False)
                 Else
-                    ShiftRef.Splits(mAction.AdjacentSplit).EndTime = NewSpan.StartTime.ToDate(mInit.BaseDate, False)
+                    ShiftRef.Splits(mAction.TargetIndex).EndTime = NewSpan.StartTime.ToDate(mInit.ShiftDate, False)
                 End If
             End If
 

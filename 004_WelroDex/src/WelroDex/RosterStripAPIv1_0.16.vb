@@ -23,7 +23,7 @@ Partial Public Class RosterStripAPIv1_0
         Else
             ' The end type is reset after the removal and before the repaint, so the strip redraws
             ' with the new last split.
-            ShiftRef.Splits.RemoveAt(mAction.iSpanIdx)
+            ShiftRef.Splits.RemoveAt(mAction.StartIndex)
             SetShiftEndType()
             Refresh()
             RaiseEvent SelectionChanged(Me)
@@ -66,7 +66,7 @@ Partial Public Class RosterStripAPIv1_0
             OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(sDeptName) Then
                 ' Locked splits are left out.
                 If IsLocked(ShiftRef.Splits(iSpanIdx)) = False Then
-                    sTempSpan = GetSpan(iSpanIdx, mInit.ShiftTimeBlock)
+                    sTempSpan = GetSpan(iSpanIdx, mInit.ShiftDate)
 
                     ' A separator goes before every split but the first.
                     If sClipboardText <> "" Then
@@ -129,15 +129,15 @@ Partial Public Class RosterStripAPIv1_0
         iStartMargin = 0
 
         'Leave the linked split at least its minimum length
-        If mAction.iSpanSplitMbrIdx <> -1 Then
-            spLinked = GetSpan(mAction.iSpanSplitMbrIdx, mInit.ShiftTimeBlock)
-            If mAction.iLinkDir = LinkDirection.Following Then
-                iEndMargin = mInit.MinSplitMinutes
+        If mAction.TargetIndex <> -1 Then
+            spLinked = GetSpan(mAction.TargetIndex, mInit.ShiftDate)
+            If mAction.PreviousMode = LinkDirection.Following Then
+                iEndMargin = mInit.EndX
                 If tEnd > spLinked.EndTime - iEndMargin Then
                     tEnd = spLinked.EndTime - iEndMargin
                 End If
             Else
-                iStartMargin = mInit.MinSplitMinutes
+                iStartMargin = mInit.EndX
                 If tStart < spLinked.StartTime + iStartMargin Then
                     tStart = spLinked.StartTime + iStartMargin
                 End If
@@ -148,19 +148,19 @@ Partial Public Class RosterStripAPIv1_0
         For iSpanIdx As Integer = 0 To ShiftRef.Splits.Count - 1
             ' The dragged split and its linked split move together, so they are never limits for
             ' each other.
-            If iSpanIdx <> mAction.iSpanIdx AndAlso iSpanIdx <> mAction.iSpanSplitMbrIdx Then
-                spCheck = GetSpan(iSpanIdx, mInit.ShiftTimeBlock)
-                If mAction.iDir = DragMode.LeftEdge Then
+            If iSpanIdx <> mAction.StartIndex AndAlso iSpanIdx <> mAction.TargetIndex Then
+                spCheck = GetSpan(iSpanIdx, mInit.ShiftDate)
+                If mAction.Mode = DragMode.LeftEdge Then
                     If spCheck.EndTime < tEnd Then
                         ' The margin keeps room for the linked split as well as the gap.
-                        If tStart < spCheck.EndTime + mInit.SplitGapMinutes + iStartMargin Then
-                            tStart = spCheck.EndTime + mInit.SplitGapMinutes + iStartMargin
+                        If tStart < spCheck.EndTime + mInit.RowIndex + iStartMargin Then
+                            tStart = spCheck.EndTime + mInit.RowIndex + iStartMargin
                         End If
                     End If
                 Else
                     If spCheck.StartTime > tStart Then
-                        If tEnd > spCheck.StartTime - mInit.SplitGapMinutes - iEndMargin Then
-                            tEnd = spCheck.StartTime - mInit.SplitGapMinutes - iEndMargin
+                        If tEnd > spCheck.StartTime - mInit.RowIndex - iEndMargin Then
+                            tEnd = spCheck.StartTime - mInit.RowIndex - iEndMargin
                         End If
                     End If
                 End If
@@ -168,24 +168,24 @@ Partial Public Class RosterStripAPIv1_0
         Next
 
         'Stop at the last split of the previous day
-        If mFixedPrevDay.Splits.Count > 0 AndAlso (ForceCheckBothSides OrElse mAction.iDir = DragMode.LeftEdge) Then
+        If mFixedPrevDay.Splits.Count > 0 AndAlso (ForceCheckBothSides OrElse mAction.Mode = DragMode.LeftEdge) Then
             tsPrev = mFixedPrevDay.Splits(mFixedPrevDay.Splits.Count - 1)
-            spPrev = New clPeriod(mInit.ShiftTimeBlock, tsPrev.StartTime, tsPrev.EndTime)
+            spPrev = New clPeriod(mInit.ShiftDate, tsPrev.StartTime, tsPrev.EndTime)
             If NewSpan.StartTime <= spPrev.EndTime Then
-                If tStart < spPrev.EndTime + mInit.SplitGapMinutes + iStartMargin Then
-                    tStart = spPrev.EndTime + mInit.SplitGapMinutes + iStartMargin
+                If tStart < spPrev.EndTime + mInit.RowIndex + iStartMargin Then
+                    tStart = spPrev.EndTime + mInit.RowIndex + iStartMargin
                 End If
             End If
             tsPrev = Nothing
         End If
 
         'Stop at the first split of the next day
-        If mFixedNextDay.Splits.Count > 0 AndAlso (ForceCheckBothSides OrElse mAction.iDir = DragMode.RightEdge) Then
+        If mFixedNextDay.Splits.Count > 0 AndAlso (ForceCheckBothSides OrElse mAction.Mode = DragMode.RightEdge) Then
             tsNext = mFixedNextDay.Splits(0)
-            spNext = New clPeriod(mInit.ShiftTimeBlock, tsNext.StartTime, tsNext.EndTime)
+            spNext = New clPeriod(mInit.ShiftDate, tsNext.StartTime, tsNext.EndTime)
             If NewSpan.EndTime >= spNext.StartTime Then
-                If tEnd > spNext.StartTime - mInit.SplitGapMinutes - iEndMargin Then
-                    tEnd = spNext.StartTime - mInit.SplitGapMinutes - iEndMargin
+                If tEnd > spNext.StartTime - mInit.RowIndex - iEndMargin Then
+                    tEnd = spNext.StartTime - mInit.RowIndex - iEndMargin
                 End If
             End If
             tsNext = Nothing
@@ -200,27 +200,27 @@ Partial Public Class RosterStripAPIv1_0
         Dim TimeSpan As clPeriod 'this is the actions selected period
         Dim NewTime As clPeriod
 
-        TimeSpan = Me.GetSpan(mAction.iSpanIdx, mInit.ShiftTimeBlock)
+        TimeSpan = Me.GetSpan(mAction.StartIndex, mInit.ShiftDate)
         NewTime = New clPeriod(TimeSpan)
-        iPixelsMoved = mAction.iMouseDownX - X
+        iPixelsMoved = mAction.Offset - X
 
-        If mAction.iDir = DragMode.LeftEdge Then
+        If mAction.Mode = DragMode.LeftEdge Then
             ' One step per 15 pixels, truncated toward zero. A mouse-down at X 100 and X 145 gives
             ' -45 pixels, -3 steps, so tMouseDown + 3.
-            NewTime.StartTime = mAction.tMouseDown - CInt(Fix(iPixelsMoved / 15))
+            NewTime.StartTime = mAction.Time - CInt(Fix(iPixelsMoved / 15))
             ' The block range is checked first; only if that holds is the minimum length enforced.
             ' MaxSpanSize may shorten the span again afterwards.
             If NewTime.StartTime < mBlocks.StartTime Then
                 NewTime.StartTime = mBlocks.StartTime
-            ElseIf GetPeriodMinutes(NewTime) < mInit.MinSplitMinutes Then
-                NewTime.StartTime = NewTime.EndTime - mInit.MinSplitMinutes
+            ElseIf GetPeriodMinutes(NewTime) < mInit.EndX Then
+                NewTime.StartTime = NewTime.EndTime - mInit.EndX
             End If
         Else
-            NewTime.EndTime = mAction.tMouseDown - CInt(Fix(iPixelsMoved / 15))
+            NewTime.EndTime = mAction.Time - CInt(Fix(iPixelsMoved / 15))
             If NewTime.EndTime > mBlocks.EndTime Then
                 NewTime.EndTime = mBlocks.EndTime
-            ElseIf GetPeriodMinutes(NewTime) < mInit.MinSplitMinutes Then
-                NewTime.EndTime = NewTime.StartTime + mInit.MinSplitMinutes
+            ElseIf GetPeriodMinutes(NewTime) < mInit.EndX Then
+                NewTime.EndTime = NewTime.StartTime + mInit.EndX
             End If
         End If
 
@@ -228,14 +228,14 @@ Partial Public Class RosterStripAPIv1_0
 
         ' Writes back, repaints and raises events only on a real change.
         If NewTime <> TimeSpan Then
-            ShiftRef.Splits(mAction.iSpanIdx).StartTime = NewTime.StartTime.ToDate(mInit.ShiftTimeBlock, False)
-            ShiftRef.Splits(mAction.iSpanIdx).EndTime = NewTime.EndTime.ToDate(mInit.ShiftTimeBlock, False)
+            ShiftRef.Splits(mAction.StartIndex).StartTime = NewTime.StartTime.ToDate(mInit.ShiftDate, False)
+            ShiftRef.Splits(mAction.StartIndex).EndTime = NewTime.EndTime.ToDate(mInit.ShiftDate, False)
             ' The linked split takes the moved edge, so the two stay joined with no gap.
-            If mAction.iSpanSplitMbrIdx <> -1 Then
-                If mAction.iLinkDir = LinkDirection.Following Then
-                    ShiftRef.Splits(mAction.iSpanSplitMbrIdx).StartTime = NewTime.EndTime.ToDate(mInit.ShiftTimeBlock, False)
+            If mAction.TargetIndex <> -1 Then
+                If mAction.PreviousMode = LinkDirection.Following Then
+                    ShiftRef.Splits(mAction.TargetIndex).StartTime = NewTime.EndTime.ToDate(mInit.ShiftDate, False)
                 Else
-                    ShiftRef.Splits(mAction.iSpanSplitMbrIdx).EndTime = NewTime.StartTime.ToDate(mInit.ShiftTimeBlock, False)
+                    ShiftRef.Splits(mAction.TargetIndex).EndTime = NewTime.StartTime.ToDate(mInit.ShiftDate, False)
                 End If
             End If
             Me.Refresh()

@@ -100,8 +100,8 @@ Namespace WelroDex
 
                     'Setup and add a split
                     x = New SolriNia.Core.Split
-                    x.StartTime = tStart.ToDate(mInit.RosterDate, False)
-                    x.EndTime = tEnd.ToDate(mInit.RosterDate, False)
+                    x.StartTime = tStart.ToDate(mInit.ShiftDate, False)
+                    x.EndTime = tEnd.ToDate(mInit.ShiftDate, False)
                     x.Department = sClip(j + 2)
                     x.Role = sRole
                     x.EndShiftType = CInt(sClip(j + 4))
@@ -181,8 +181,8 @@ Namespace WelroDex
                 End Select
             Next
 
-            ' mAction.SplitIndex must be a valid index into Splits.
-            ShiftRef.Splits(mAction.SplitIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
+            ' mAction.StartIndex must be a valid index into Splits.
+            ShiftRef.Splits(mAction.StartIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
 
             SplitEndType = modEnums.enmSplitEnds.NORMAL
             Me.Refresh()
@@ -198,12 +198,12 @@ Namespace WelroDex
                 Exit Sub
             End If
 
-            ShiftRef.Splits(mAction.SplitIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
+            ShiftRef.Splits(mAction.StartIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
 
             ' The search starts at the selected split. Only the first split accepted by
             ' PrintSplitDetails is marked. If none is accepted, the selected split stays NORMAL.
-            For j = mAction.SplitIndex To ShiftRef.Splits.Count - 1
-                If _comodMain.PrintSplitDetails(ShiftRef.Splits, j, mInit.RosterDate, modEnums.enmSplitEnds.UNTIL_CLOSE) Then
+            For j = mAction.StartIndex To ShiftRef.Splits.Count - 1
+                If _comodMain.PrintSplitDetails(ShiftRef.Splits, j, mInit.ShiftDate, modEnums.enmSplitEnds.UNTIL_CLOSE) Then
                     ShiftRef.Splits(j).EndShiftType = SolriNia.Core.ShiftEndType.UNTIL_CLOSE
                     Exit For
                 End If
@@ -223,11 +223,11 @@ Namespace WelroDex
                 Exit Sub
             End If
 
-            ShiftRef.Splits(mAction.SplitIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
+            ShiftRef.Splits(mAction.StartIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
 
             ' Same search as for until-close, marking at most one split UNTIL_REQUIRED.
-            For j = mAction.SplitIndex To ShiftRef.Splits.Count - 1
-                If _comodMain.PrintSplitDetails(ShiftRef.Splits, j, mInit.RosterDate, modEnums.enmSplitEnds.UNTIL_REQUIRED) Then
+            For j = mAction.StartIndex To ShiftRef.Splits.Count - 1
+                If _comodMain.PrintSplitDetails(ShiftRef.Splits, j, mInit.ShiftDate, modEnums.enmSplitEnds.UNTIL_REQUIRED) Then
                     ShiftRef.Splits(j).EndShiftType = SolriNia.Core.ShiftEndType.UNTIL_REQUIRED
                     Exit For
                 End If
@@ -245,10 +245,10 @@ Namespace WelroDex
                 Exit Sub
             End If
 
-            ShiftRef.Splits(mAction.SplitIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
+            ShiftRef.Splits(mAction.StartIndex).EndShiftType = SolriNia.Core.ShiftEndType.NORMAL
 
             ' Only the first split can be marked FROM_OPEN.
-            If _comodMain.PrintSplitDetails(ShiftRef.Splits, 0, mInit.RosterDate, modEnums.enmSplitEnds.FROM_OPEN) Then
+            If _comodMain.PrintSplitDetails(ShiftRef.Splits, 0, mInit.ShiftDate, modEnums.enmSplitEnds.FROM_OPEN) Then
                 ShiftRef.Splits(0).EndShiftType = SolriNia.Core.ShiftEndType.FROM_OPEN
             End If
 

@@ -15,7 +15,7 @@ Partial Public Class RosterStripAPIv1_0
         ' it still ends up marked. With one split only split 0 is marked; with more, the last
         ' split is marked too.
         If Me.ShiftRef.Splits.Count > 0 Then
-            Me.ShiftRef.Splits(Me.mAction.iSelectedSplit).EndShiftType = ShiftEndType.NORMAL
+            Me.ShiftRef.Splits(Me.mAction.StartIndex).EndShiftType = ShiftEndType.NORMAL
             Me.ShiftRef.Splits(0).EndShiftType = ShiftEndType.FROM_OPEN_UNTIL_CLOSE
 
             If Me.ShiftRef.Splits.Count > 1 Then
@@ -42,7 +42,7 @@ Partial Public Class RosterStripAPIv1_0
     Private Sub tsmiOpenUntilRequired_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         If Me.ShiftRef.Splits.Count > 0 Then
-            Me.ShiftRef.Splits(Me.mAction.iSelectedSplit).EndShiftType = ShiftEndType.NORMAL
+            Me.ShiftRef.Splits(Me.mAction.StartIndex).EndShiftType = ShiftEndType.NORMAL
             Me.ShiftRef.Splits(0).EndShiftType = ShiftEndType.FROM_OPEN_UNTIL_REQUIRED
 
             ' Computed even for a single split but only used when there are at least two.
@@ -93,9 +93,9 @@ Partial Public Class RosterStripAPIv1_0
     ''' <param name="e">The <see cref="System.EventArgs" /> instance containing the event data.</param>
     Private Sub tsmiInsertIntoShift_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        If Not Me.ShiftRef Is Nothing AndAlso Me.mAction.iSelectedSplit <= Me.ShiftRef.Splits.Count - 1 Then
+        If Not Me.ShiftRef Is Nothing AndAlso Me.mAction.StartIndex <= Me.ShiftRef.Splits.Count - 1 Then
 
-            Dim prdInsert As clPeriod = Me.GetSpan(Me.mAction.iSelectedSplit, Me.mInit.TimeBase)
+            Dim prdInsert As clPeriod = Me.GetSpan(Me.mAction.StartIndex, Me.mInit.ShiftDate)
 
             ' Only periods longer than 60 minutes can be split; a period of exactly 60 minutes
             ' gets the message.
@@ -111,7 +111,7 @@ Partial Public Class RosterStripAPIv1_0
                 ' roles that pass RoleMeetsPHRule for the selected span are offered.
                 If Not Me.mbRoleVisible Is Nothing Then
                     For lvPos = 0 To Me.mbRoleVisible.Length - 1
-                        If mbRoleVisible(lvPos) = True AndAlso Me.RoleMeetsPHRule(lvPos, Me.GetSpan(Me.mAction.iSelectedSplit, Me.mInit.TimeBase)) Then
+                        If mbRoleVisible(lvPos) = True AndAlso Me.RoleMeetsPHRule(lvPos, Me.GetSpan(Me.mAction.StartIndex, Me.mInit.ShiftDate)) Then
                             myRoleInfo = New frmInsertInto.clRoleInfo
                             myRoleInfo.Name = Me.msRoleList(lvPos).Name
                             myRoleInfo.ForeColour = Me.mcolRoleText(lvPos)
@@ -134,7 +134,7 @@ Partial Public Class RosterStripAPIv1_0
 
                 End If
 
-                Dim frmRole As New frmInsertInto(lvList, prdInsert, lvMinutes, Me.mInit.TimeFormat)
+                Dim frmRole As New frmInsertInto(lvList, prdInsert, lvMinutes, Me.mInit.EndX)
 
                 frmRole.ShowDialog(Me)
 
@@ -145,32 +145,32 @@ Partial Public Class RosterStripAPIv1_0
                     ' selected split's old end. For example, a 09:00–17:00 split with start 12:00
                     ' and 30 minutes becomes 09:00–12:00, then the new role 12:00–12:30, then
                     ' 12:30–17:00.
-                    tsplit.StartTime = (frmRole.RetStartTime + frmRole.RetMinutes).ToDate(Me.mInit.TimeBase, False)
-                    tsplit.EndTime = Me.ShiftRef.Splits(Me.mAction.iSelectedSplit).EndTime
-                    Me.ShiftRef.Splits(Me.mAction.iSelectedSplit).EndTime = frmRole.RetStartTime.ToDate(Me.mInit.TimeBase, False)
+                    tsplit.StartTime = (frmRole.RetStartTime + frmRole.RetMinutes).ToDate(Me.mInit.ShiftDate, False)
+                    tsplit.EndTime = Me.ShiftRef.Splits(Me.mAction.StartIndex).EndTime
+                    Me.ShiftRef.Splits(Me.mAction.StartIndex).EndTime = frmRole.RetStartTime.ToDate(Me.mInit.ShiftDate, False)
 
                     ' Each split insert needs an msInvalid entry at the same index so the two
                     ' lists stay aligned. The remainder copies the department and role of the
                     ' split it was cut from.
-                    Me.ShiftRef.Splits.Insert(Me.mAction.iSelectedSplit + 1, tsplit)
-                    Me.msInvalid.Insert(Me.mAction.iSelectedSplit + 1, "")
-                    Me.DeptIndex(Me.mAction.iSelectedSplit + 1) = Me.DeptIndex(Me.mAction.iSelectedSplit)
-                    Me(Me.mAction.iSelectedSplit + 1) = Me(Me.mAction.iSelectedSplit)
+                    Me.ShiftRef.Splits.Insert(Me.mAction.StartIndex + 1, tsplit)
+                    Me.msInvalid.Insert(Me.mAction.StartIndex + 1, "")
+                    Me.DeptIndex(Me.mAction.StartIndex + 1) = Me.DeptIndex(Me.mAction.StartIndex)
+                    Me(Me.mAction.StartIndex + 1) = Me(Me.mAction.StartIndex)
 
                     ' With no role name, only the remainder is inserted, so the chosen minutes
                     ' between the two splits are covered by no split.
                     If frmRole.RetRoleName <> "" Then
                         'split that is being inserted - 
                         Dim newsplit As SolriNia.Core.Split = New SolriNia.Core.Split
-                        newsplit.StartTime = frmRole.RetStartTime.ToDate(Me.mInit.TimeBase, False)
-                        newsplit.EndTime = (frmRole.RetStartTime + frmRole.RetMinutes).ToDate(Me.mInit.TimeBase, False)
+                        newsplit.StartTime = frmRole.RetStartTime.ToDate(Me.mInit.ShiftDate, False)
+                        newsplit.EndTime = (frmRole.RetStartTime + frmRole.RetMinutes).ToDate(Me.mInit.ShiftDate, False)
 
                         ' Inserting at the same index again pushes the remainder one place down,
                         ' giving the order original, inserted role, remainder.
-                        Me.ShiftRef.Splits.Insert(Me.mAction.iSelectedSplit + 1, newsplit)
-                        Me.DeptIndex(Me.mAction.iSelectedSplit + 1) = Me.DeptIndex(Me.mAction.iSelectedSplit)
-                        Me(Me.mAction.iSelectedSplit + 1) = Me.GetRoleIndex(frmRole.RetRoleName)
-                        Me.msInvalid.Insert(Me.mAction.iSelectedSplit + 1, "")
+                        Me.ShiftRef.Splits.Insert(Me.mAction.StartIndex + 1, newsplit)
+                        Me.DeptIndex(Me.mAction.StartIndex + 1) = Me.DeptIndex(Me.mAction.StartIndex)
+                        Me(Me.mAction.StartIndex + 1) = Me.GetRoleIndex(frmRole.RetRoleName)
+                        Me.msInvalid.Insert(Me.mAction.StartIndex + 1, "")
 
                     End If
 
@@ -210,11 +210,11 @@ Partial Public Class RosterStripAPIv1_0
 
         If Me.ShiftRef.Splits.Count > 0 Then
 
-            Me.ShiftRef.Splits(Me.mAction.iSelectedSplit).EndShiftType = ShiftEndType.NORMAL
+            Me.ShiftRef.Splits(Me.mAction.StartIndex).EndShiftType = ShiftEndType.NORMAL
 
             ' Split 0 is marked only when PrintSplitDetails returns True. Otherwise it keeps its
             ' old end type, unless it was the selected split and was just reset to NORMAL.
-            If PrintSplitDetails(Me.ShiftRef.Splits, 0, Me.mInit.TimeBase, modEnums.enmSplitEnds.FIRST_PATIENT) Then
+            If PrintSplitDetails(Me.ShiftRef.Splits, 0, Me.mInit.ShiftDate, modEnums.enmSplitEnds.FIRST_PATIENT) Then
                 Me.ShiftRef.Splits(0).EndShiftType = ShiftEndType.FIRST_PATIENT
 
             End If
@@ -236,7 +236,7 @@ Partial Public Class RosterStripAPIv1_0
     Private Sub tsmiFromPatientUntilClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         If Me.ShiftRef.Splits.Count > 0 Then
-            Me.ShiftRef.Splits(Me.mAction.iSelectedSplit).EndShiftType = ShiftEndType.NORMAL
+            Me.ShiftRef.Splits(Me.mAction.StartIndex).EndShiftType = ShiftEndType.NORMAL
             Me.ShiftRef.Splits(0).EndShiftType = ShiftEndType.FIRST_PATIENT_UNTIL_CLOSE
 
             If Me.ShiftRef.Splits.Count > 1 Then
@@ -262,7 +262,7 @@ Partial Public Class RosterStripAPIv1_0
 
         ' Same steps as the open-until-required handler, using the first-patient end types.
         If Me.ShiftRef.Splits.Count > 0 Then
-            Me.ShiftRef.Splits(Me.mAction.iSelectedSplit).EndShiftType = ShiftEndType.NORMAL
+            Me.ShiftRef.Splits(Me.mAction.StartIndex).EndShiftType = ShiftEndType.NORMAL
             Me.ShiftRef.Splits(0).EndShiftType = ShiftEndType.FIRST_PATIENT_UNTIL_REQUIRED
 
             Dim iNext As Integer = Me.GetNextValidSplitIndex()

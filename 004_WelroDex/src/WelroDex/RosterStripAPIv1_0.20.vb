@@ -247,7 +247,38 @@ Partial Public Class RosterStripAPIv1_0
         Public StartIndex As Integer, TargetIndex As Integer = -1
         Public PreviousMode As RosterStripAPIv1_0.DragMode
 
+        ''' <summary>
+        ''' What the mouse is doing. Several names stand for one state: no action, and sizing a
+        ''' new split.
+        ''' </summary>
+        Public Enum ActionKind
+            None = 0
+            Idle = 0
+            Nothing_Happening = 0
+            SizeBlock = 1
+            NewSplit = 1
+            Move = 2
+            Resize = 3
+            ResizeLinked = 4
+            MicroResize = 5
+        End Enum
+
     End Class
+
+    ''' <summary>Which edge of a split is dragged; a new split is sized at its end.</summary>
+    Private Enum DragMode
+        MoveStart = 0
+        LeftEdge = 0
+        MoveEnd = 1
+        RightEdge = 1
+        Sizing = 1
+    End Enum
+
+    ''' <summary>Where the split joined to the dragged one lies: Following has its start moved.</summary>
+    Private Enum LinkDirection
+        Following = DragMode.MoveStart
+        Preceding = DragMode.MoveEnd
+    End Enum
 
     Private Class Indicator
         ''' <summary>

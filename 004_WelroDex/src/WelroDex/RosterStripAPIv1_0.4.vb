@@ -37,7 +37,7 @@ Partial Public Class RosterStripAPIv1_0
 
         ' The spans are copied into the indicator's own list, so later changes to the caller's
         ' list do not affect it. ClearIndicators must run first or mIndicators is Nothing.
-        NewIndicator.Spans.AddRange(Spans)
+        NewIndicator.Periods.AddRange(Spans)
         NewIndicator.Colour = Colour
         mIndicators.Add(NewIndicator)
     End Sub
@@ -146,9 +146,9 @@ Partial Public Class RosterStripAPIv1_0
             If TypeOf ListOfLeave Is clsLeaveDates Then
 
                 For iLeaveCount = 0 To ListOfLeave.Count - 1
-                    ThisStaffCode = CStr(ListOfLeave.Item(iLeaveCount).StaffCode)
-                    ALeaveDay = CType(ListOfLeave.Item(iLeaveCount).ShiftStruct, modSubmitted.clShiftStruct)
-                    FirstDate = ListOfLeave.Item(iLeaveCount).LeaveDate.Date
+                    ThisStaffCode = CStr(ListOfLeave.Item(iLeaveCount).getStaffCode)
+                    ALeaveDay = CType(ListOfLeave.Item(iLeaveCount).getLeaveShiftStruct, modSubmitted.clShiftStruct)
+                    FirstDate = ListOfLeave.Item(iLeaveCount).getDateOfLeave.Date
 
                     ' FirstDate has no time part, so FromDate must also be a bare date or no leave
                     ' will ever match.

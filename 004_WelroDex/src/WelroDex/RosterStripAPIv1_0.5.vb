@@ -18,7 +18,7 @@ Partial Public Class RosterStripAPIv1_0
 
                 Split = ShiftRef.Splits(DeleteSplitIndex)
 
-                Dim FixedSplit As New clPeriod(mInit.Init, Split.StartTime, Split.EndTime)
+                Dim FixedSplit As New clPeriod(mInit.ShiftDate, Split.StartTime, Split.EndTime)
 
                 'gets the fixed size of the split
                 FixedSplit = MaxSpanSize(FixedSplit, True)
@@ -30,8 +30,8 @@ Partial Public Class RosterStripAPIv1_0
                     ShiftRef.Splits.RemoveAt(DeleteSplitIndex)
 
                 Else
-                    Split.StartTime = FixedSplit.StartTime.ToDate(mInit.Init, False)
-                    Split.EndTime = FixedSplit.EndTime.ToDate(mInit.Init, False)
+                    Split.StartTime = FixedSplit.StartTime.ToDate(mInit.ShiftDate, False)
+                    Split.EndTime = FixedSplit.EndTime.ToDate(mInit.ShiftDate, False)
                 End If
                 Split = Nothing
             Next
@@ -43,15 +43,15 @@ Partial Public Class RosterStripAPIv1_0
         Me.ReadOnlySplitText = ReadOnlySplitText
 
         mDayPHParts = Clone(DayPHParts)
-        Dim FixedSplit As New clPeriod(mInit.Init, Split.StartTime, Split.EndTime)
+        Dim FixedSplit As New clPeriod(mInit.ShiftDate, Split.StartTime, Split.EndTime)
 
         'gets the fixed size of the split
         FixedSplit = MaxSpanSize(FixedSplit, True)
 
         ' The trimmed times are written into the caller's split even when it turns out empty and
         ' is not added.
-        Split.StartTime = FixedSplit.StartTime.ToDate(mInit.Init, False)
-        Split.EndTime = FixedSplit.EndTime.ToDate(mInit.Init, False)
+        Split.StartTime = FixedSplit.StartTime.ToDate(mInit.ShiftDate, False)
+        Split.EndTime = FixedSplit.EndTime.ToDate(mInit.ShiftDate, False)
 
         ' A zero-length split is discarded silently: no role, department or event is set.
         If Split.EndTime > Split.StartTime Then
@@ -161,7 +161,7 @@ Partial Public Class RosterStripAPIv1_0
     End Property
     Public Function GetTimeX(ByVal CheckTime As Date) As Integer
         'converts a time to its position in the containing strip
-        Dim t As New clTime(mInit.Init, CheckTime)
+        Dim t As New clTime(mInit.ShiftDate, CheckTime)
         Return GetStartTimePosition(mBlocks, t)
     End Function
 
@@ -174,7 +174,7 @@ Partial Public Class RosterStripAPIv1_0
                               ByVal NormalFillColour As System.Drawing.Color, ByVal InvalidTextColour As System.Drawing.Color,
                               ByVal InvalidFillColour As System.Drawing.Color, ByVal Roles As List(Of RoleInfo), _
                               ByVal RoleTextColours As List(Of Color), ByVal RoleFillColours As List(Of Color))
-        mInit.MinimumSplitMins = MinimumSplitMins
+        mInit.EndX = MinimumSplitMins
 
         ' Roles are reloaded first, which rebuilds the menu. The single Refresh at the end
         ' repaints with both the role and the normal colours.

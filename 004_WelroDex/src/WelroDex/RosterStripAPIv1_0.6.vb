@@ -98,7 +98,7 @@ Namespace WelroDex
 
             ' Resets any action still in progress so it does not carry over into the new shift's
             ' data.
-            mAction.Status = RosterAction.ActionKind.Nothing_Happening 'reset it
+            mAction.Kind = RosterAction.ActionKind.Nothing_Happening 'reset it
             ShiftRef = Shift
             msInvalid = New List(Of String)
             mClockMarks = Nothing
@@ -125,8 +125,8 @@ Namespace WelroDex
             '' - for if want to erase it all, and start again.
             mDayPHParts = Clone(Of List(Of clPeriod))(DayPHParts) 'eg, used by Clock Functions of employee past the end of the day (which have been automatically added.
             ' SplitIndex -1 means no split is selected.
-            mAction.Status = RosterAction.ActionKind.Nothing_Happening
-            mAction.SplitIndex = -1
+            mAction.Kind = RosterAction.ActionKind.Nothing_Happening
+            mAction.StartIndex = -1
 
             If ShiftRef IsNot Nothing Then
                 If ClearLockedSplitsAsWell = True Then
@@ -172,11 +172,11 @@ Namespace WelroDex
         ByVal Roles As List(Of RoleInfo), ByVal RoleTextColours As List(Of Color), ByVal RoleFillColours As List(Of Color), _
         ByVal Depts() As String, ByVal DeptTextColours() As Color, ByVal DeptFillColours() As Color, _
         ByVal SkipDeptRoleLinkingStuff As Boolean)
-            mInit.RosterDate = DateTime
-            mInit.Span = Span
-            mInit.BlockMinutes = BlockMinutes
-            mInit.MinimumSplitMins = MinimumSplitMins
-            mInit.MinimumMinutesBetweenSplits = MinimumMinutesBetweenSplits
+            mInit.ShiftDate = DateTime
+            mInit.Period = Span
+            mInit.StartX = BlockMinutes
+            mInit.EndX = MinimumSplitMins
+            mInit.RowIndex = MinimumMinutesBetweenSplits
 
             ' Menu layout is held until all the role and department items are added.
             mnuRightClick.SuspendLayout()
@@ -190,7 +190,7 @@ Namespace WelroDex
             End If
             mnuRightClick.ResumeLayout()
 
-            mAction.Status = RosterAction.ActionKind.Nothing_Happening
+            mAction.Kind = RosterAction.ActionKind.Nothing_Happening
 
             mcolNormText = NormalTextColour
             mcolNormFill = NormalFillColour
@@ -205,7 +205,7 @@ Namespace WelroDex
             mFixedPrevDay = New Shift
             mFixedNextDay = New Shift
 
-            mInit.IsInitialised = True
+            mInit.IsValid = True
             Me.Refresh()
         End Sub
 #End Region
@@ -216,13 +216,13 @@ Namespace WelroDex
         Public Sub Initialise(ByVal DateTime As Date, ByVal Span As clPeriod, _
         ByVal BlockMinutes As Integer, ByVal MinimumSplitMins As Integer, ByVal MinimumMinutesBetweenSplits As Integer, _
         ByVal NormalTextColour As Color, ByVal NormalFillColour As Color, ByVal InvalidTextColour As Color, ByVal InvalidFillColour As Color)
-            mInit.RosterDate = DateTime
-            mInit.Span = Span
-            mInit.BlockMinutes = BlockMinutes
-            mInit.MinimumSplitMins = MinimumSplitMins
-            mInit.MinimumMinutesBetweenSplits = MinimumMinutesBetweenSplits
+            mInit.ShiftDate = DateTime
+            mInit.Period = Span
+            mInit.StartX = BlockMinutes
+            mInit.EndX = MinimumSplitMins
+            mInit.RowIndex = MinimumMinutesBetweenSplits
 
-            mAction.Status = RosterAction.ActionKind.Nothing_Happening
+            mAction.Kind = RosterAction.ActionKind.Nothing_Happening
 
             mcolNormText = NormalTextColour
             mcolNormFill = NormalFillColour
@@ -235,7 +235,7 @@ Namespace WelroDex
             mFixedPrevDay = New Shift
             mFixedNextDay = New Shift
 
-            mInit.IsInitialised = True
+            mInit.IsValid = True
             Me.Refresh()
         End Sub
 

@@ -124,7 +124,7 @@ Partial Public Class RosterStripAPIv1_0
       en = ShiftRef.Splits.Count - 1
 
       While st <= en
-         bounds = mBlocks.Bounds(GetSpan(st, mInit.RosterDate))
+         bounds = mBlocks.Bounds(GetSpan(st, mInit.ShiftDate))
 
          ' Both edges are inclusive, so where two splits touch, the lower index wins.
          If X >= bounds.Left AndAlso X <= bounds.Right Then

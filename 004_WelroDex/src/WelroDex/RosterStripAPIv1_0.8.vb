@@ -53,7 +53,7 @@ Partial Public Class RosterStripAPIv1_0
             End If
         Next
 
-        cbo = mBlocks.Bounds(GetSpan(Split, mInit.Resolution))
+        cbo = mBlocks.Bounds(GetSpan(Split, mInit.ShiftDate))
         pillarbo = cbo
 
         roleindex = Me(Split)
@@ -118,7 +118,7 @@ Partial Public Class RosterStripAPIv1_0
 
         texToDraw = GetRoleName(roleindex)
 
-        thisspan = GetSpan(Split, mInit.Resolution)
+        thisspan = GetSpan(Split, mInit.ShiftDate)
         toDraw = thisspan.ToString(True)
 
         ' USE_GLOBAL takes each split's own EndShiftType and does not depend on EndsLast.

@@ -55,7 +55,7 @@ Partial Public Class RosterStripAPIv1_0
 #Region " SHIFT REPRESENTATION "
 
     Private Sub DrawFixedSplit(ByVal gr As Graphics, ByVal Split As Split, ByVal x As Integer, ByVal y As Integer)
-        Dim iSplit As clPeriod = New clPeriod(mInit.WageSystem, Split.StartTime, Split.EndTime)
+        Dim iSplit As clPeriod = New clPeriod(mInit.ShiftDate, Split.StartTime, Split.EndTime)
         Dim BlkBounds As clBlocks.Boundary
         Dim Color As Color = SystemColors.InactiveCaption
         Dim Bounds As Rectangle
@@ -96,14 +96,14 @@ Partial Public Class RosterStripAPIv1_0
         Dim wid As Integer
         Dim sp As clPeriod
         Dim iEnd As Integer
-        sp = GetSpan(Split, mInit.WageSystem)
+        sp = GetSpan(Split, mInit.ShiftDate)
         For iEnd = 0 To mIndicators.Count - 1
-            For Index = 0 To mIndicators(iEnd).klOT_List.Count - 1
-                If sp.IsWithin(mIndicators(iEnd).klOT_List(Index), True) Then
-                    x1 = GetTimeX(mIndicators(iEnd).klOT_List(Index).StartTime)
+            For Index = 0 To mIndicators(iEnd).Periods.Count - 1
+                If sp.IsWithin(mIndicators(iEnd).Periods(Index), True) Then
+                    x1 = GetTimeX(mIndicators(iEnd).Periods(Index).StartTime)
                     ' One pixel is taken off so adjacent indicators stay apart; overtime narrower
                     ' than that gives a width of zero or less and is skipped.
-                    wid = GetTimeX(mIndicators(iEnd).klOT_List(Index).EndTime) - x1 - 1
+                    wid = GetTimeX(mIndicators(iEnd).Periods(Index).EndTime) - x1 - 1
                     If wid > 0 Then
                         ' Overtime fills the lower half, e.g. Height 22 puts it at y + 10 with
                         ' height 10.
@@ -128,7 +128,7 @@ Partial Public Class RosterStripAPIv1_0
         For pi = 0 To mDayPHParts.Count - 1
             ' In the by-employee view holiday parts are drawn even when they cover the whole day.
             If mbRosterByEmployeeView OrElse IsPartDayPublicHoliday() Then
-                sp = GetSpan(Split, mInit.WageSystem)
+                sp = GetSpan(Split, mInit.ShiftDate)
                 If mDayPHParts(pi).OverlapMinutes(sp) > 0 Then
                     startOffset = 0
                     widthOffset = 0
@@ -137,8 +137,8 @@ Partial Public Class RosterStripAPIv1_0
                     i = mDayPHParts(pi).StartTime - sp.StartTime
                     If i >= 0 Then osa = mDayPHParts(pi).StartTime Else osa = sp.StartTime
                     If mDayPHParts(pi).EndTime - sp.EndTime < 0 Then oea = mDayPHParts(pi).EndTime Else oea = sp.EndTime
-                    startOffset = GetTimeX(osa.ToDate(mInit.WageSystem, False))
-                    widthOffset = GetTimeX(oea.ToDate(mInit.WageSystem, False)) - startOffset - 1
+                    startOffset = GetTimeX(osa.ToDate(mInit.ShiftDate, False))
+                    widthOffset = GetTimeX(oea.ToDate(mInit.ShiftDate, False)) - startOffset - 1
                     ' The holiday band sits in the upper half, e.g. Height 22 gives a band 9
                     ' pixels high at y + 2.
                     gr.FillRectangle(New SolidBrush(Color.Maroon), startOffset, y + 2, widthOffset, CInt((Me.Height - 4) / 2))
@@ -168,10 +168,10 @@ Partial Public Class RosterStripAPIv1_0
 
     Private Sub RosterStrip_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs)
         With mInit
-            If .IsReady Then
+            If .IsValid Then
                 ' Blocks are rebuilt for the new width before clock times and repaint use their x
                 ' positions.
-                mBlocks = New clBlocks(.DisplayStart, .DisplayEnd, Me.Width)
+                mBlocks = New clBlocks(.Period, .StartX, Me.Width)
                 ' CLOCKTIMES LOCATIONS ARE SET IN THIS.LAYOUT() EVENT
                 RefreshClockTimes()
                 ' SEE: PRIVATE SUB LAYOUT() EVENT

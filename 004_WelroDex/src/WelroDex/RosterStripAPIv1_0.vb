@@ -111,5 +111,120 @@ Partial Public Class RosterStripAPIv1_0
 
     Public ShiftRef As SolriNia.Core.Shift  'when the render is used, can be used to store reference to prior, after or shift being displayed. 
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CompareTimes(ByVal first As Object, ByVal second As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.CompareTimes(first, second)
+    End Function
+
+    Friend Shared Function ConcatFourStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+        Return Global.WelroDex.Xero.modXero.ConcatFourStrings(first, second, third, fourth)
+    End Function
+
+    Friend Shared Function GetCursor(ByVal ctl As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.GetCursor(ctl)
+    End Function
+
+    Friend Shared Function GetLoggedInUserIndex(ByVal access As Object) As Integer
+        Return Global.CompilerShims.RosterHelpers.GetLoggedInUserIndex(access)
+    End Function
+
+    Friend Shared Function GetStringListCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetStringListCount(target)
+    End Function
+
+    Friend Shared Function StartProcess(ByVal fileName As Object) As Object
+        Return Global.WelroDex.Xero.modXero.StartProcess(fileName)
+    End Function
+
+    Friend Shared Function GetClearMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).tsmiClear
+    End Function
+
+    Friend Shared Function GetCopyMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).tsmiCopy
+    End Function
+
+    Friend Shared Function GetCutMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).tsmiCut
+    End Function
+
+    Friend Shared Function GetDropDownItems(ByVal target As Object) As Object
+        Return DirectCast(target, ToolStripDropDownItem).DropDownItems
+    End Function
+
+    Friend Shared Function GetInsertIntoShiftMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).tsmiInsertIntoShift
+    End Function
+
+    Friend Shared Function GetItemName(ByVal target As Object) As Object
+        Return DirectCast(target, ToolStripItem).Name
+    End Function
+
+    Friend Shared Function GetKeyboard(ByVal target As Object) As Object
+        Return DirectCast(target, Devices.Computer).Keyboard
+    End Function
+
+    Friend Shared Function GetMouseButton(ByVal target As Object) As MouseButtons
+        Return DirectCast(target, MouseEventArgs).Button
+    End Function
+
+    Friend Shared Function GetMouseX(ByVal target As Object) As Integer
+        Return DirectCast(target, MouseEventArgs).X
+    End Function
+
+    Friend Shared Function GetMouseY(ByVal target As Object) As Integer
+        Return DirectCast(target, MouseEventArgs).Y
+    End Function
+
+    Friend Shared Function GetPasteMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).tsmiPaste
+    End Function
+
+    Friend Shared Function GetRightClickMenu(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).mnuRightClick
+    End Function
+
+    Friend Shared Function GetSearchTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).tstbSearch
+    End Function
+
+    Friend Shared Function GetSplitGroupCount(ByVal target As Object) As Integer
+        Return DirectCast(target, SolriNia.Core.APIIDGroupList(Of SolriNia.Core.Split)).Count
+    End Function
+
+    Friend Shared Function GetTipMain(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv1_0).tipMain
+    End Function
+
+    Friend Shared Function GetToolStripItems(ByVal target As Object) As Object
+        Return DirectCast(target, ToolStrip).Items
+    End Function
+
+    Friend Shared Function IsCtrlKeyDown(ByVal target As Object) As Boolean
+        Return DirectCast(target, Devices.Keyboard).CtrlKeyDown
+    End Function
+
+    Friend Shared Sub SetItemText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, ToolStripItem).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetItemVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, ToolStripItem).Visible = value
+    End Sub
+
+    Friend Shared Function GetArrangedElementCount(ByVal target As Object) As Integer
+        Return DirectCast(target, Windows.Forms.Layout.ArrangedElementCollection).Count
+    End Function
+
+    Friend Shared Function IsShiftKeyDown(ByVal target As Object) As Boolean
+        Return DirectCast(target, Devices.Keyboard).ShiftKeyDown
+    End Function
+
+    Friend Shared Function GetItemTag(ByVal target As Object) As Object
+        Return Global.WelroDex.frmNewLookStaffEdit_API.GetItemTag(target)
+    End Function
 End Class
 End Namespace

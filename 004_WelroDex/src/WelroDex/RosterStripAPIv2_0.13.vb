@@ -84,7 +84,7 @@ Partial Class RosterStripAPIv2_0
         End If
 
         ' In compact view, listeners get the raw move before this control handles it.
-        If DesignerHelpers.ExternalProvider.IsCompactView Then
+        If AppSettings.ControlHelpers.CaptureInProgress Then
             RaiseEvent Refer_MouseMove(sender, e)
         End If
 

@@ -202,7 +202,40 @@ Partial Public Class RosterStripAPIv2_0
 		Public LastMinute As Integer
 		Public TargetSlot As ClickMode
 
+		''' <summary>
+		''' What the mouse is doing. None, mmNone, NoState and DONT_MOVE are no action; NewSplit is
+		''' sizing a new split.
+		''' </summary>
+		Public Enum ActionStateValue
+			None = 0
+			mmNone = 0
+			NoState = 0
+			DONT_MOVE = 0
+			Size_Split = 1
+			NewSplit = 1
+			Move_Split = 2
+			_2_MoveSplit = 2
+			Resize_Split = 3
+			_3_ResizeSplit = 3
+			_4_MobileClockEvent = 4
+			Micro_Resize_Split = 5
+		End Enum
+
 	End Class
+
+	''' <summary>
+	''' The dragged edge (SourceSlot: 0 the start, 1 the end; a new split is sized at its end) and
+	''' the joined split's edge that follows it (TargetSlot: 0 its start, 1 its end).
+	''' </summary>
+	Private Enum ClickMode
+		Left = 0
+		SplitHandleIsRight = 0
+		AcceptSplitAfter = 0
+		Right = 1
+		SplitHandleIsLeft = 1
+		AcceptSplitBefore = 1
+		SizeSplit = 1
+	End Enum
 
 #End Region
 

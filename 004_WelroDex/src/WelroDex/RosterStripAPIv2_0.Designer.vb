@@ -30,7 +30,7 @@ Partial Class RosterStripAPIv2_0
 
         ' This call is required by the designer.
         InitializeComponent()
-        If AppSettings.ControlHelpers.IsCompactView Then
+        If AppSettings.ControlHelpers.CaptureInProgress Then
             Me.Font = New Font(Me.Font.FontFamily, 10.5)
         End If
         InitializeMnuRightClick(ShowInsertRow, ShowCopyAcross, ShowUntilCloseAndRequired)
@@ -109,7 +109,7 @@ Partial Class RosterStripAPIv2_0
 
         ' This call is required by the designer.
         InitializeComponent()
-        If AppSettings.ControlHelpers.IsCompactView Then
+        If AppSettings.ControlHelpers.CaptureInProgress Then
             Me.Font = New Font(Me.Font.FontFamily, 10.5)
         End If
         InitializeMnuRightClick(ShowInsertRow, ShowCopyAcross, ShowUntilCloseAndRequired)

@@ -225,6 +225,14 @@ Partial Public Class SimpleSalonAPI
             Me.InterfaceType = ExternalInterfaces.enExternalInterfaces.SimpleSalon
         End Sub
 
+        ''' <summary>
+        ''' The site with this code; its settings are read by doRead.
+        ''' </summary>
+        Public Sub New(ByVal SiteCode As String)
+            Me.New()
+            Me.SiteCode = SiteCode
+        End Sub
+
 
         Public Function doRead() As Boolean
 

@@ -46,6 +46,16 @@ Partial Public Class SimpleSalonAPI
         SS_SignKey = "<sign-key>"
     End Sub
 
+    ''' <summary>
+    ''' The client for one site: its SimpleSalon settings and the program's settings of the site.
+    ''' </summary>
+    Public Sub New(ByVal SiteInfo As SimpleSalonSiteInfo, ByVal GarviDex As clGarviDexSettings)
+        Me.UseSiteInfo = SiteInfo
+        Me.Sitecode = If(SiteInfo Is Nothing, "", SiteInfo.SiteCode)
+        Me.GarviDex = GarviDex
+        _rateLimiter = New clRateLimitChecker
+    End Sub
+
     Public Function Login() As Boolean
         Dim MasterSS As SimpleSalonSiteInfo
         Dim checkTime As Date
@@ -245,5 +255,8 @@ Partial Public Class SimpleSalonAPI
 
 #End Region 'Implemented Functions
 
+    Friend Shared Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

@@ -617,5 +617,13 @@ Public Class Surveys
         Run_DramerexSqlCmd(AllSql)
         Return True
     End Function
+
+    Friend Shared Function Get_DramerexTable(ByVal SqlT As String) As DataTable
+        Return Global.WelroDex.DramerexRestAPI.restModDramerex.Get_DramerexTable(SqlT)
+    End Function
+
+    Friend Shared Function Run_DramerexSqlCmd(ByVal SqlT As String) As String
+        Return Global.WelroDex.DramerexRestAPI.restModDramerex.Run_DramerexSqlCmd(SqlT)
+    End Function
 End Class
 End Namespace

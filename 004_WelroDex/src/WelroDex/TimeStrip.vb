@@ -26,7 +26,7 @@ Public Class TimeStrip
         DoubleBuffered = True
 
         ' Set before Initialise so the font is in place before any measuring.
-        If ControlHelpers.IsCompactView Then
+        If ControlHelpers.CaptureInProgress Then
             Font = New Font(gCloudRosterFontName, LARGE_FONT_SIZE, FontStyle.Bold)
         End If
 
@@ -60,7 +60,7 @@ Public Class TimeStrip
 
         ' In compact view Initialise's own SetBounds must not trigger Resize, which would rebuild
         ' mBlocks from the stored span and block minutes.
-        If ControlHelpers.IsCompactView Then
+        If ControlHelpers.CaptureInProgress Then
             mbIgnoreResize = True
         End If
 
@@ -68,7 +68,7 @@ Public Class TimeStrip
         ' 600 with overhang 10 gives 620, and Resize subtracts the 20 again.
         SetBounds(0, 0, Width + OverhangOverShift * 2, Height, BoundsSpecified.Size)
 
-        If ControlHelpers.IsCompactView Then
+        If ControlHelpers.CaptureInProgress Then
             mbIgnoreResize = False
 
             mbNewLookBlockIsPastMidnight = New List(Of Boolean)
@@ -124,19 +124,19 @@ Public Class TimeStrip
         ' before the range tests. For example, -2 gives 10pm, 27 gives 3am and 38 gives 2pm.
         Select Case LabelTime.Hour
             Case Is < 0
-                lblNew.Text = (LabelTime.Hour + 12).ToString & If(ControlHelpers.IsCompactView, "pm", "pm")
+                lblNew.Text = (LabelTime.Hour + 12).ToString & If(ControlHelpers.CaptureInProgress, "pm", "pm")
             Case 0, 24
-                lblNew.Text = If(ControlHelpers.IsCompactView, "12am", "12am")
+                lblNew.Text = If(ControlHelpers.CaptureInProgress, "12am", "12am")
             Case 12, 36
-                lblNew.Text = If(ControlHelpers.IsCompactView, "12pm", "12pm")
+                lblNew.Text = If(ControlHelpers.CaptureInProgress, "12pm", "12pm")
             Case Is > 36
-                lblNew.Text = (LabelTime.Hour - 36).ToString & If(ControlHelpers.IsCompactView, "pm", "pm")
+                lblNew.Text = (LabelTime.Hour - 36).ToString & If(ControlHelpers.CaptureInProgress, "pm", "pm")
             Case Is > 24
-                lblNew.Text = (LabelTime.Hour - 24).ToString & If(ControlHelpers.IsCompactView, "am", "am")
+                lblNew.Text = (LabelTime.Hour - 24).ToString & If(ControlHelpers.CaptureInProgress, "am", "am")
             Case Is > 12
-                lblNew.Text = (LabelTime.Hour - 12).ToString & If(ControlHelpers.IsCompactView, "pm", "pm")
+                lblNew.Text = (LabelTime.Hour - 12).ToString & If(ControlHelpers.CaptureInProgress, "pm", "pm")
             Case Else
-                lblNew.Text = LabelTime.Hour.ToString & If(ControlHelpers.IsCompactView, "am", "am")
+                lblNew.Text = LabelTime.Hour.ToString & If(ControlHelpers.CaptureInProgress, "am", "am")
         End Select
 
         lblNew.Parent = Me
@@ -144,7 +144,7 @@ Public Class TimeStrip
         lblNew.Tag = LabelTime
 
         ' The text is already set, so the AutoSize width used for centring is current.
-        If ControlHelpers.IsCompactView Then
+        If ControlHelpers.CaptureInProgress Then
             'Centre the label vertically at the start of its block
             lblNew.SetBounds(Left, ((Me.Height - lblNew.Height) / 2), 0, 0, BoundsSpecified.Location)
             lblNew.TextAlign = ContentAlignment.MiddleCenter
@@ -198,7 +198,7 @@ Public Class TimeStrip
 
         'New Look 24 hour time band background
         '=====================================
-        If ControlHelpers.IsCompactView Then
+        If ControlHelpers.CaptureInProgress Then
             ' The background is filled first. Past-midnight and then public holiday shading are
             ' painted over it, so later fills win.
             rectBackgnd = New Rectangle(0, 0, mBlocks(mBlocks.Count - 1).Right + 1, Height)
@@ -212,7 +212,7 @@ Public Class TimeStrip
             x2 = mBlocks.StartTimePos(mBlocks.EndTime) + miOverhangOverShift
             rectExtent = New Rectangle(x1, 0, x2 - x1, Height)
 
-            If ControlHelpers.IsCompactView AndAlso UseRebrandDarkMode() Then
+            If ControlHelpers.CaptureInProgress AndAlso UseRebrandDarkMode() Then
                 e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(180, 180, 180)), rectExtent)
             Else
                 e.Graphics.FillRectangle(Brushes.Black, rectExtent)
@@ -230,7 +230,7 @@ Public Class TimeStrip
             e.Graphics.FillRectangle(Brushes.Maroon, rectPH)
         Next
 
-        If Not ControlHelpers.IsCompactView Then
+        If Not ControlHelpers.CaptureInProgress Then
             Exit Sub
         End If
 
@@ -261,7 +261,7 @@ Public Class TimeStrip
                 bthisBlockIsPH = True
                 ' Looks two blocks ahead. If that block exists and is not public holiday, this
                 ' block is drawn unshaded; near the end of the list it stays shaded.
-                If ControlHelpers.IsCompactView AndAlso mbNewLookBlockIsPH(i) Then
+                If ControlHelpers.CaptureInProgress AndAlso mbNewLookBlockIsPH(i) Then
                     If i + 2 <= mbNewLookBlockIsPH.Count - 1 AndAlso Not mbNewLookBlockIsPH(i + 2) Then
                         bthisBlockIsPH = False
                     End If
@@ -271,7 +271,7 @@ Public Class TimeStrip
                     daporpmColor = Color.White
                     e.Graphics.FillRectangle(Brushes.Maroon, rectOfBlock)
                 ElseIf mbNewLookBlockIsPastMidnight(i) Then
-                    If ControlHelpers.IsCompactView AndAlso UseRebrandDarkMode() Then
+                    If ControlHelpers.CaptureInProgress AndAlso UseRebrandDarkMode() Then
                         e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(180, 180, 180)), rectOfBlock)
                         daporpmColor = Color.White
                     Else
@@ -325,7 +325,7 @@ Public Class TimeStrip
 
         ' Compact view has no labels to move, so it only rebuilds the blocks and hour width and
         ' repaints at once.
-        If ControlHelpers.IsCompactView Then
+        If ControlHelpers.CaptureInProgress Then
             If mbIgnoreResize = True Then
                 Return
             End If
@@ -347,8 +347,8 @@ Public Class TimeStrip
         'Move each X00 Label over the start of its Block
         For i = 0 To mBlocks.Count - 1
             If mBlocks(i).Span.StartTime.Minute = 0 Then
-                If Not ControlHelpers.IsCompactView OrElse i <> mBlocks.Count - 1 Then
-                    Controls("lblTimeStrip" & i).Left = miOverhangOverShift + mBlocks(i).Left - If(ControlHelpers.IsCompactView, 0, Controls("lblTimeStrip" & i).Width / 2)
+                If Not ControlHelpers.CaptureInProgress OrElse i <> mBlocks.Count - 1 Then
+                    Controls("lblTimeStrip" & i).Left = miOverhangOverShift + mBlocks(i).Left - If(ControlHelpers.CaptureInProgress, 0, Controls("lblTimeStrip" & i).Width / 2)
                 End If
             End If
         Next

@@ -73,12 +73,15 @@ Partial Public Class Utils
             Return IDX ' still negative to say no more
         End Function
 
+        ' Repeats clThreadRunner.eRunnerstate of Utils.19.vb (line 15), the fuller copy that is built.
+#If False Then
         Enum eRunnerstate
             Notstarted
             Started
             Finished
             Aborted
         End Enum
+#End If
 
         Public ThreadStates As List(Of eRunnerstate)
         Public RunnerState As eRunnerstate

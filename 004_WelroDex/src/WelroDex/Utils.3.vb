@@ -10,12 +10,15 @@ Imports C1.Win.C1FlexGrid
 Namespace WelroDex
 Partial Public Class Utils
 
+    ' Repeats the GetUserName declaration of Utils.vb (line 51), the copy that is built.
+#If False Then
     ''' <summary>
     ''' The ANSI entry point fills a preallocated String passed ByVal. nSize carries the buffer
     ''' length in and the length written out.
     ''' </summary>
     Declare Function GetUserName Lib "advapi32.dll" Alias "GetUserNameA" _
     (ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
+#End If
 
     Public Sub PrintC1Grid(ByVal c1grid As C1FlexGrid, ByVal title As String, _
                            Optional ByVal LandScape As Boolean = True, _

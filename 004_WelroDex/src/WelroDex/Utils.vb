@@ -211,5 +211,8 @@ Partial Public Class Utils
 
     End Function
 
+    Friend Shared Function GetStringById(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

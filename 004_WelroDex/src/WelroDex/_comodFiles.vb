@@ -73,6 +73,16 @@ Public Module _comodFiles
 
     ' Machine Settings
     Public Machine As clMachineSettings
+    ''' <summary>
+    ''' The machine settings file (Settings.wms), as a path part that follows the folder above the
+    ''' program's own.
+    ''' </summary>
+    Public Const sMachineSettingsFile As String = "\Settings.wms"
+    ''' <summary>
+    ''' The login location file in the user's application data folder (its development-mode
+    ''' counterpart is DevelopmentLocationV2.xml).
+    ''' </summary>
+    Public Const sLocationFile As String = "LocationV2.xml"
 
     Public Paths As clPaths
 

@@ -468,7 +468,7 @@ Partial Public Module _comodMain
             Else
                 ' Only this branch reports a missing main site. The API-key branch just leaves it
                 ' out of the lists.
-                SiteDialogs.Instance2.ShowNoMainSite(frm, True, False)
+                StartupHelpers.StartupTasks.ShowNoMainSite(frm, True, False)
             End If
         End If
 

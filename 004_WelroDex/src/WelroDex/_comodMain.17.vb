@@ -155,7 +155,7 @@ Partial Public Module _comodMain
         ' Five command-line arguments mean the program was launched with site credentials. The
         ' user type is then saved straight away.
         If My.Application.CommandLineArgs.Count = 5 Then
-            _comodFiles.Loc.UserType = _comodFiles.Access.UserType
+            _comodFiles.AppCredentials.UserType = _comodFiles.Access.UserType
             SaveLocationSettings()
         End If
 
@@ -164,36 +164,36 @@ Partial Public Module _comodMain
         Dim MainSiteDescription As String = g.Items(0).Description
 
         Dim LoginUsername As String
-        If String.IsNullOrEmpty(_comodFiles.Loc.Username) = False Then
-            LoginUsername = _comodFiles.Loc.Username
+        If String.IsNullOrEmpty(_comodFiles.AppCredentials.Username) = False Then
+            LoginUsername = _comodFiles.AppCredentials.Username
         Else
             LoginUsername = g.Items(0).Name
         End If
 
         Dim LoginAPIKey As String
-        If String.IsNullOrEmpty(_comodFiles.Loc.APIKey) Then
+        If String.IsNullOrEmpty(_comodFiles.AppCredentials.APIKey) Then
             LoginAPIKey = g.Items(0).APIKey
         Else
-            LoginAPIKey = _comodFiles.Loc.APIKey
+            LoginAPIKey = _comodFiles.AppCredentials.APIKey
         End If
 
         Dim LoginAPISecret As String
-        If String.IsNullOrEmpty(_comodFiles.Loc.APISecret) Then
+        If String.IsNullOrEmpty(_comodFiles.AppCredentials.APISecret) Then
             LoginAPISecret = g.Items(0).APISecret
         Else
-            LoginAPISecret = _comodFiles.Loc.APISecret
+            LoginAPISecret = _comodFiles.AppCredentials.APISecret
         End If
 
         ' Saved username, key and secret are kept only when there are two or more sites and at
         ' least one of the saved key and secret is non-empty. Otherwise the first site's values
         ' are used.
-        If g.Items.Count = 1 OrElse (_comodFiles.Loc.APIKey = "" AndAlso _comodFiles.Loc.APISecret = "") Then
+        If g.Items.Count = 1 OrElse (_comodFiles.AppCredentials.APIKey = "" AndAlso _comodFiles.AppCredentials.APISecret = "") Then
             LoginUsername = g.Items(0).Name
             LoginAPIKey = g.Items(0).APIKey
             LoginAPISecret = g.Items(0).APISecret
         End If
 
-        If _comodFiles.Loc.APIKey = "" AndAlso _comodFiles.Loc.APISecret = "" Then
+        If _comodFiles.AppCredentials.APIKey = "" AndAlso _comodFiles.AppCredentials.APISecret = "" Then
             LoginUsername = g.Items(0).Name
             LoginAPIKey = g.Items(0).APIKey
             LoginAPISecret = g.Items(0).APISecret
@@ -282,9 +282,9 @@ Partial Public Module _comodMain
             SwitchToTestServer(BridaToAPIv2_0)
         End If
 
-        _comodFiles.Loc.Username = LoginUsername
-        _comodFiles.Loc.APIKey = LoginAPIKey
-        _comodFiles.Loc.APISecret = LoginAPISecret
+        _comodFiles.AppCredentials.Username = LoginUsername
+        _comodFiles.AppCredentials.APIKey = LoginAPIKey
+        _comodFiles.AppCredentials.APISecret = LoginAPISecret
 
         Dim item1 As clAccess.User
 

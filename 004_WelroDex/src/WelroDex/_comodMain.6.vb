@@ -54,7 +54,7 @@ Partial Public Module _comodMain
         Return OrigClockFile
     End Function
 
-    Public Function WagelochAPIClone(Of T)(item As Object) As T
+    Public Function BridatoAPIClone(Of T)(item As T) As T
         If item Is Nothing Then Return Nothing
         If FASTER = True Then
             Return APIClone(Of Object)(item)
@@ -74,7 +74,7 @@ Partial Public Module _comodMain
 
                 Dim r As Boolean = False
 
-                Dim NewClocks As APIIDList(Of ClockTimes.ClockTime) = WagelochAPIClone(Of APIIDList(Of ClockTimes.ClockTime))(ClockFileToMerge.Days(d).Entries(ee).Times)
+                Dim NewClocks As APIIDList(Of ClockTimes.ClockTime) = BridatoAPIClone(Of APIIDList(Of ClockTimes.ClockTime))(ClockFileToMerge.Days(d).Entries(ee).Times)
                 Dim ix As Integer = -1
                 For s As Integer = 0 To OrigClockFile.Days(d).Entries.Count - 1
                     If OrigClockFile.Days(d).Entries(s).StaffId = ClockFileToMerge.Days(d).Entries(ee).StaffId Then

@@ -322,5 +322,24 @@ Partial Public Module _comodMain
     End Function
 
 
+    Friend Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Function GetOriginalUsername() As Object
+        Return Global.App.RosterHelpers.GetOriginalUsername()
+    End Function
+
+    Friend Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Function GetSplitCount(ByVal target As Object) As Integer
+        Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Split)).Count
+    End Function
 End Module
 End Namespace

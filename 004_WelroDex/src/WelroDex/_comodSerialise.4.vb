@@ -34,7 +34,7 @@ Partial Public Module _comodSerialise
             '*****CLOUD EXTERNAL STUFF*****
             'Login to the external clock file folder if we've chosen to read it
             If ReadExternalClockTimes Then
-                If Not StartupHelpers.StartupTasks.LoginExternalClockFolder(Nothing, Cloud.Session.modSession.Host, Paths(Cloud.Session.modSession.Host, GarviDex.ExternalClockFileUsername), GarviDex.ExternalClockFileUsername, GarviDex.ExternalClockFileInstallCode, True) Then
+                If Not StartupHelpers.StartupTasks.ConnectToSite(Nothing, Cloud.Session.modSession.Host, Paths(Cloud.Session.modSession.Host, GarviDex.ExternalClockFileUsername), GarviDex.ExternalClockFileUsername, GarviDex.ExternalClockFileInstallCode, True) Then
                     ' If the external folder login fails, the session is forced back to this site
                     ' before continuing.
                     Cloud.Session.modSession.ForceLoginDetails("", SiteName, "", True)

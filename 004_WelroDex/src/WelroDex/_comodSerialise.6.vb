@@ -254,7 +254,7 @@ Partial Public Module _comodSerialise
         ' ShowNoMainSite is only called when SwitchBack is True. The settings restore below
         ' happens either way.
         If SwitchBack Then
-            SiteDialogs.Instance2.ShowNoMainSite(Form, False, False)
+            StartupHelpers.StartupTasks.ShowNoMainSite(Form, False, False)
         End If
         '
         If ReEnableControlsOnSuccess Then

@@ -31,11 +31,11 @@ Partial Public Module _comodSerialise
                 ' The same server-plus-resource key is used both for the path lookup and for the
                 ' credential switch. A declined or failed switch returns False before any settings
                 ' are read.
-                If Not SiteDialogs.Instance2.SwitchCredentials(Form, ServerName & GetStringResource(210402), CStr(GetPathByKeys(_comodFiles.Paths, ServerName & GetStringResource(210402), SiteUsername)), SiteUsername, SiteInstallCode, False) Then
+                If Not StartupHelpers.StartupTasks.ConnectToSite(Form, ServerName & GetStringResource(210402), CStr(GetPathByKeys(_comodFiles.Paths, ServerName & GetStringResource(210402), SiteUsername)), SiteUsername, SiteInstallCode, False) Then
                     Return False
                 End If
             Else
-                If Not SiteDialogs.Instance2.SwitchCredentials(Form, Site.Server & GetStringResource(210402), CStr(GetPathByKeys(_comodFiles.Paths, Site.Server & GetStringResource(210402), Site.Username)), Site.Username, Site.InstallCode, False) Then
+                If Not StartupHelpers.StartupTasks.ConnectToSite(Form, Site.Server & GetStringResource(210402), CStr(GetPathByKeys(_comodFiles.Paths, Site.Server & GetStringResource(210402), Site.Username)), Site.Username, Site.InstallCode, False) Then
                     Return False
                 End If
             End If

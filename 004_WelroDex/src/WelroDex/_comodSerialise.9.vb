@@ -86,9 +86,9 @@ Partial Public Module _comodSerialise
         Dim Site As clGarviDexSettings.clSite = GarviDex.Sites(SiteIndexWithPayroll)
         ' The lock file path is built from the payroll site's server, and its password is passed
         ' to the unlock.
-        SiteDialogs.Instance2.FileUnLock(Form, Site.Server & CStr(GetStringResource(210402)), CStr(GetPathByKeys(Paths, Site.Server & StringTable.StringTable.GetMessageText(210402), Site.SiteName)), Site.SiteName, Site.Password, False)
+        StartupHelpers.StartupTasks.ConnectToSite(Form, Site.Server & CStr(GetStringResource(210402)), CStr(GetPathByKeys(Paths, Site.Server & StringTable.StringTable.GetMessageText(210402), Site.SiteName)), Site.SiteName, Site.Password, False)
 
-        Call SiteDialogs.Instance2.ShowNoMainSite(Form, ReEnableControlsOnSuccess, False)
+        Call StartupHelpers.StartupTasks.ShowNoMainSite(Form, ReEnableControlsOnSuccess, False)
 
         ' The result of FileUnLock is not checked, so True means only that an unlock was
         ' attempted.

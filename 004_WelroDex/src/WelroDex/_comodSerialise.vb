@@ -59,8 +59,8 @@ Partial Public Module _comodSerialise
             If My.Application.CommandLineArgs.Count = 5 Then
                 Exit Sub
             End If
-            ' Loc must already be loaded, since it is dereferenced here.
-            LocOpts.LocationName = Loc.LocationName
+            ' AppCredentials must already be loaded, since it is dereferenced here.
+            LocOpts.LocationName = AppCredentials.LocationName
         End If
     End Sub
     Public Sub WriteLocOpts(ByVal Form As System.Windows.Forms.Form)
@@ -76,9 +76,9 @@ Partial Public Module _comodSerialise
         If My.Application.CommandLineArgs.Count = 5 Then
         Else
             If outLocationOptionsToChange.LocationName = "" Then
-                outLocationOptionsToChange.LocationName = Loc.LocationName
+                outLocationOptionsToChange.LocationName = AppCredentials.LocationName
             End If
-            WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.Write(Nothing, Loc.Username, gOrigLocationOptions, outLocationOptionsToChange, False, True)
+            WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.Write(Nothing, AppCredentials.Username, gOrigLocationOptions, outLocationOptionsToChange, False, True)
         End If
         WelroDex.SecurityUtilsv2_0.modAPISecurityv2_0.WriteLoginSettings(Nothing, Access.UserName, GetAccessPassword(Access), gOrigLoginSettings, outLoginSettingsToChange, False, True)
         ' The uploaded login settings become gOrigLoginSettings, and gCurrentLoginSettings is
@@ -89,18 +89,18 @@ Partial Public Module _comodSerialise
     Public Sub ReadLocationSettings()
         Dim FromAppData As Boolean
         FromAppData = False
-        Loc = WelroDex.Cloud.Session.modSession.ReadTheObject(Of clLocation)(False, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, New clLocation, True, True, FromAppData, False)
+        AppCredentials = WelroDex.Cloud.Session.modSession.ReadTheObject(Of clLocation)(False, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, New clLocation, True, True, FromAppData, False)
         ' ReadAPIObject is tried only when ReadTheObject did not report a file load.
         If Not FromAppData Then
-            Loc = ReadAPIObject(Of clLocation)(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, New clLocation, False, False, False, False, False)
+            AppCredentials = ReadAPIObject(Of clLocation)(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, New clLocation, False, False, False, False, False)
         End If
         ' Only with no command-line arguments: if the file written by WriteLocationSettings is at
-        ' this path, Loc is replaced by the development location data and the file is deleted, so
+        ' this path, AppCredentials is replaced by the development location data and the file is deleted, so
         ' the swap happens once.
         If My.Application.CommandLineArgs.Count = 0 Then
             If My.Computer.FileSystem.FileExists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile) Then
                 My.Computer.FileSystem.ReadAllText(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile)
-                Loc = ReadLocationDataInDevMode()
+                AppCredentials = ReadLocationDataInDevMode()
                 My.Computer.FileSystem.DeleteFile(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile)
             End If
         End If
@@ -122,13 +122,13 @@ Partial Public Module _comodSerialise
         ' The file holding sDebugMainSiteName is written only with more than one command-line
         ' argument and a different username, and never over an existing file.
         If My.Application.CommandLineArgs.Count > 1 Then
-            If Loc.Username <> sDebugMainSiteName Then
+            If AppCredentials.Username <> sDebugMainSiteName Then
                 If Not My.Computer.FileSystem.FileExists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile) Then
                     My.Computer.FileSystem.WriteAllText(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & sLocationFile, sDebugMainSiteName, False)
                 End If
             End If
         End If
-        WriteAPIObject(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, Loc, False, False, "", False)
+        WriteAPIObject(False, Nothing, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\", sLocationFile, AppCredentials, False, False, "", False)
     End Sub
     Public Function ReadGlobalSettings(ByVal Form As System.Windows.Forms.Form, ByVal GetLock As Boolean, _
                               Optional ByVal ReEnableControlsOnSuccess As Boolean = True, _
@@ -197,6 +197,58 @@ Partial Public Module _comodSerialise
         ' As with mappings, GlobalSettings is filled whatever Read returns.
         ReadParallelsAPI2_0 = WelroDex.ParallelUtilsv2_0.modAPIParallelsv2_0.Read(Form, SiteName, outOrigParallels, outParallelsToChange, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
         WelroDex.ParallelUtilsv2_0.modAPIParallelsv2_0.PopulateclGlobalSettings(GlobalSettings, outParallelsToChange)
+    End Function
+
+    Friend Function GetStringResource(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Sub ApplyPastelColours()
+        Global.App.RosterHelpers.ApplyPastelColours()
+    End Sub
+
+    Friend Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Function ConvertGlobalSettingsForPrinting(ByVal settings As Object, ByVal mappings As Object, ByVal UsingXero As Boolean) As Object
+        Return Global.App.RosterHelpers.ConvertGlobalSettingsForPrinting(settings, mappings, UsingXero)
+    End Function
+
+    Friend Function ConvertPayLevelsForPrinting(ByVal payDetails As Object) As Object
+        Return Global.App.RosterHelpers.ConvertPayLevelsForPrinting(payDetails)
+    End Function
+
+    Friend Function ConvertQualificationForPrinting(ByVal payDetails As Object) As Object
+        Return Global.App.RosterHelpers.ConvertQualificationForPrinting(payDetails)
+    End Function
+
+    Friend Function ConvertQualificationsForPrinting(ByVal payDetails As Object) As Object
+        Return Global.App.RosterHelpers.ConvertQualificationsForPrinting(payDetails)
+    End Function
+
+    Friend Function GetPathByKeys(ByVal paths As Object, ByVal firstKey As Object, ByVal secondKey As Object) As Object
+        Return Global.WelroDex.frmMultiSiteTimeSheets.GetPathByKeys(paths, firstKey, secondKey)
+    End Function
+
+    Friend Function ToUpperText(ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.ToUpperText(text)
+    End Function
+
+    Friend Function TrimText(ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.TrimText(text)
+    End Function
+
+    Friend Function GetAccessPassword(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).Password
+    End Function
+
+    Friend Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return Global.WelroDex._comodMain.UseCustomisedAwardFromTimesheetOrServer(sheet, award)
     End Function
 End Module
 End Namespace

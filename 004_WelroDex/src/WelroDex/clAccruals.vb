@@ -71,6 +71,17 @@ Namespace WelroDex
             IsDay = False
             IsWeek = False
         End Sub
+        Public Sub New(ByVal Type As enmAdjustType, ByVal Minutes As Single, ByVal Effective As Date, ByVal Comment As String,
+                       ByVal FromTimesheet As Boolean, ByVal TimesheetEndDate As Date, ByVal IsDay As Boolean, ByVal IsWeek As Boolean)
+            Me.Type = Type
+            Me.Minutes = Minutes
+            Me.Effective = Effective
+            Me.Comment = Comment
+            Me.FromTimesheet = FromTimesheet
+            Me.TimesheetEndDate = TimesheetEndDate
+            Me.IsDay = IsDay
+            Me.IsWeek = IsWeek
+        End Sub
         Public Overrides Function ToString() As String
             Return Format(Me.Effective, StringTable.StringTable.GetMessageText(22826)) & StringTable.StringTable.GetMessageText(25846) & Me.Type.ToString & StringTable.StringTable.GetMessageText(4832) & Me.GetHourWeekDayText
         End Function

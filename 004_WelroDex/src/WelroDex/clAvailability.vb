@@ -1,4 +1,4 @@
-Imports Roster.Comparison
+Imports RosterComparisons
 
 Namespace WelroDex
 <Serializable()>

@@ -6,7 +6,10 @@ Namespace WelroDex
 Partial Public Class clDB_Reckon_Hosted
     Implements PayrollExporter.IAppInfo
 
+    ' Repeats the XmlRoot attribute of EmployeePayrollInfoMod in clDB_Reckon_Hosted.13.vb (line 144), which is built.
+#If False Then
     <XmlRoot(ElementName:="EmployeePayrollInfoMod")>
+#End If
     Partial Public Class EmployeePayrollInfoMod
 
         <XmlElement(ElementName:="IsUsingTimeDataToCreatePaychecks")>

@@ -207,7 +207,7 @@ Namespace WelroDex
                 ' Any exception while reading existing entries, prompting or overwriting them is
                 ' swallowed, and posting continues with the inserts.
                 Try
-                    Dim XmlTimesheets As QbxmlSession = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(InsertXmlResponse)
+                    Dim XmlTimesheets As QBXML = GenericXmlSerializer.DeserializeObject(Of QBXML)(InsertXmlResponse)
 
                     If XmlTimesheets.QBXMLMsgsRs.TimeTrackingQueryRs IsNot Nothing AndAlso XmlTimesheets.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet IsNot Nothing AndAlso XmlTimesheets.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet.Count > 0 Then
                         Dim ApplyTimesheetUpdates As Boolean = False

@@ -22,13 +22,13 @@ Partial Public Class clDB_Reckon_Hosted
 
             _companyFilePath = ""
             _employeeLines = New List(Of clEmpLines)
-            _existingEmployees = New QbxmlSession
-            _employeeInfoXml = New QbxmlSession
+            _existingEmployees = New QBXML
+            _employeeInfoXml = New QBXML
             _employeeInfo = New clDBEmpInfo
-            _payrollWageResponse = New QbxmlSession
-            _classQueryXml = New QbxmlSession
-            _customerQueryXml = New QbxmlSession
-            _itemServiceResponse = New QbxmlSession
+            _payrollWageResponse = New QBXML
+            _classQueryXml = New QBXML
+            _customerQueryXml = New QBXML
+            _itemServiceResponse = New QBXML
             _currentEmployeeIndex = 0
             ' The mappings are saved before any request, so they are stored even if a later query
             ' fails.
@@ -51,7 +51,7 @@ Partial Public Class clDB_Reckon_Hosted
             End Try
             ' Wage items are always fetched; the class, customer and service queries depend on the
             ' mappings.
-            _payrollWageResponse = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(resultString)
+            _payrollWageResponse = GenericXmlSerializer.DeserializeObject(Of QBXML)(resultString)
 
             If Mappings.ByDepartment OrElse Mappings.ByRole Then
 
@@ -73,7 +73,7 @@ Partial Public Class clDB_Reckon_Hosted
                         MessageBox.Show(_parentForm, Err.Description, "Error")
                         Return False
                     End Try
-                    _classQueryXml = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(resultString)
+                    _classQueryXml = GenericXmlSerializer.DeserializeObject(Of QBXML)(resultString)
                 End If
 
                 If Mappings.PromptCred OrElse (Mappings.ByDepartment AndAlso Mappings.ByRole) Then
@@ -91,7 +91,7 @@ Partial Public Class clDB_Reckon_Hosted
                         MessageBox.Show(_parentForm, Err.Description, "Error")
                         Return False
                     End Try
-                    _customerQueryXml = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(resultString)
+                    _customerQueryXml = GenericXmlSerializer.DeserializeObject(Of QBXML)(resultString)
                 End If
 
             End If
@@ -108,7 +108,7 @@ Partial Public Class clDB_Reckon_Hosted
                     outError = errormsg
                     Return False
                 Else
-                    _itemServiceResponse = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(resultString)
+                    _itemServiceResponse = GenericXmlSerializer.DeserializeObject(Of QBXML)(resultString)
                 End If
             End If
 
@@ -140,7 +140,7 @@ Partial Public Class clDB_Reckon_Hosted
 
         Dim resultString As String
         Dim errormsg As String
-        Dim mEmp As QbxmlSession
+        Dim mEmp As QBXML
         Dim UseDate As Date
 
         Dim headerString As String
@@ -191,7 +191,7 @@ Partial Public Class clDB_Reckon_Hosted
 
         Try
 
-            mEmp = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(resultString)
+            mEmp = GenericXmlSerializer.DeserializeObject(Of QBXML)(resultString)
 
             Dim y As Integer
             Dim EmpIndex As Integer

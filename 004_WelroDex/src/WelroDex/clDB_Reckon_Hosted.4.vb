@@ -10,8 +10,8 @@ Partial Public Class clDB_Reckon_Hosted
         Dim Ret As EmployeeRet
         Dim BaseRate As Single
         Dim BaseWageName As String
-        Dim EmployeeXML As QbxmlSession
-        Dim VendorXML As QbxmlSession
+        Dim EmployeeXML As QBXML
+        Dim VendorXML As QBXML
         Dim Vendors As List(Of ReckonApiBridge.VendorSummary)
         Dim VendorCompany As String
         Dim VendorContact As String
@@ -35,10 +35,10 @@ Partial Public Class clDB_Reckon_Hosted
             outResult = New clDBEmpInfo
             ' Reset before parsing so a failed or empty response leaves no employees from an
             ' earlier read. Write_Staff_Record then finds no match and sends nothing.
-            _existingEmployees = New QbxmlSession
+            _existingEmployees = New QBXML
 
             If ResponseXML <> "" Then
-                EmployeeXML = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(ResponseXML)
+                EmployeeXML = GenericXmlSerializer.DeserializeObject(Of QBXML)(ResponseXML)
 
                 ' Only a negative status is treated as failure. With zero or positive the
                 ' employees are loaded.
@@ -140,10 +140,10 @@ Partial Public Class clDB_Reckon_Hosted
                 End Try
 
                 ' Reset so a failed vendor read leaves no vendors from an earlier read.
-                _employeeInfoXml = New QbxmlSession
+                _employeeInfoXml = New QBXML
 
                 If ResponseXML <> "" Then
-                    VendorXML = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(ResponseXML)
+                    VendorXML = GenericXmlSerializer.DeserializeObject(Of QBXML)(ResponseXML)
 
                     If Not (VendorXML.QBXMLMsgsRs.VendorQueryRs.statusCode < 0) Then
                         If VendorXML.QBXMLMsgsRs.VendorQueryRs.VendorRet IsNot Nothing Then

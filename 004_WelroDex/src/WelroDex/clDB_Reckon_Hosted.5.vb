@@ -228,7 +228,7 @@ Partial Public Class clDB_Reckon_Hosted
         Dim ret As New List(Of String)
 
         If Not b = "" Then
-            Dim QB As QbxmlSession = GenericXmlSerializer.DeserializeObject(Of QbxmlSession)(b)
+            Dim QB As QBXML = GenericXmlSerializer.DeserializeObject(Of QBXML)(b)
             ' A negative status code is treated as failure and yields an empty list. An empty
             ' response also yields an empty list.
             If QB.QBXMLMsgsRs.PayrollItemWageQueryRs.StatusCode >= 0 Then

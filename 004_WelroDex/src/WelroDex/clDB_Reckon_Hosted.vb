@@ -8,13 +8,13 @@ Namespace WelroDex
 Partial Public Class clDB_Reckon_Hosted : Implements PayrollExporter.IAppInfo
 
     Private _parentForm As Form
-    Private _existingEmployees As QbxmlSession
-    Private _employeeInfoXml As QbxmlSession
+    Private _existingEmployees As QBXML
+    Private _employeeInfoXml As QBXML
     Private _employeeInfo As clDBEmpInfo
-    Private _payrollWageResponse As QbxmlSession
-    Private _classQueryXml As QbxmlSession
-    Private _itemServiceResponse As QbxmlSession
-    Private _customerQueryXml As QbxmlSession
+    Private _payrollWageResponse As QBXML
+    Private _classQueryXml As QBXML
+    Private _itemServiceResponse As QBXML
+    Private _customerQueryXml As QBXML
     Private _employeeLines As List(Of clEmpLines)
     Private _periodEndDate As Date
     Private _isWeekly As Boolean
@@ -79,5 +79,20 @@ Partial Public Class clDB_Reckon_Hosted : Implements PayrollExporter.IAppInfo
 
     End Function
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ShowMessage(ByVal owner As IWin32Window, ByVal text As String, Optional ByVal Style As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal caption As Object = Nothing) As DialogResult
+        Return Global.MessageDialogs.MessageBoxCompat.ShowMessage(owner, text, Style, caption)
+    End Function
+
+    Friend Shared Function GetTimeTrackingEntityRef(ByVal target As Object) As Object
+        Return DirectCast(target, TimeTrackingRet).EntityRef
+    End Function
+
+    Friend Shared Function GetEntityListId(ByVal target As Object) As Object
+        Return DirectCast(target, EntityRef).ListID
+    End Function
 End Class
 End Namespace

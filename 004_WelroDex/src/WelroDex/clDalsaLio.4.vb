@@ -242,103 +242,103 @@ Partial Public Class clDalsaLio
 
         If intLongRoleDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ' The count is followed by one of two texts, chosen by whether the count is exactly 1,
             ' and then by the text naming this exception.
-            rptRow.Cells.AddText(CStr(intLongRoleDays & IIf(intLongRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(23900)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intLongRoleDays & IIf(intLongRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(23900)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intNoBreakDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intNoBreakDays & IIf(intNoBreakDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(23950)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intNoBreakDays & IIf(intNoBreakDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(23950)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intShortBlockDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intShortBlockDays & IIf(intShortBlockDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24020)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intShortBlockDays & IIf(intShortBlockDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24020)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intBreakRoleDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intBreakRoleDays & IIf(intBreakRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24074)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intBreakRoleDays & IIf(intBreakRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24074)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intExtraRoleDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intExtraRoleDays & IIf(intExtraRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24134)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intExtraRoleDays & IIf(intExtraRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24134)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intMarkedRoleDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intMarkedRoleDays & IIf(intMarkedRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24172)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intMarkedRoleDays & IIf(intMarkedRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24172)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intBreakExtraDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intBreakExtraDays & IIf(intBreakExtraDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24214)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intBreakExtraDays & IIf(intBreakExtraDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24214)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intAltBreakDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intAltBreakDays & IIf(intAltBreakDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24284)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intAltBreakDays & IIf(intAltBreakDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24284)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intDayMinutesDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intDayMinutesDays & IIf(intDayMinutesDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24366)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intDayMinutesDays & IIf(intDayMinutesDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24366)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
         If intFlaggedRoleDays > 0 Then
             rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(CStr(intFlaggedRoleDays & IIf(intFlaggedRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24406)), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(CStr(intFlaggedRoleDays & IIf(intFlaggedRoleDays = 1, Global.StringTable.StringTable.GetMessageText(23874), Global.StringTable.StringTable.GetMessageText(23886)) & Global.StringTable.StringTable.GetMessageText(24406)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+            rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             ExceptionReport.Sections(0).Rows.Add(rptRow)
         End If
 
@@ -347,11 +347,11 @@ Partial Public Class clDalsaLio
         If blnShortWeek Then
             If Not blnTest Then
                 rptRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-                rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-                rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-                rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-                rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(24446), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
-                rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rptRow.Cells.AddText(strExceptionName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rptRow.Cells.AddText(strResourceName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rptRow.Cells.AddText(strResourceNumber, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(24446), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rptRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(23304), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
                 ExceptionReport.Sections(0).Rows.Add(rptRow)
             End If
         End If

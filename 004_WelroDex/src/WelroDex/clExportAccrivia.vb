@@ -14,7 +14,7 @@ Public Class clExportAccrivia
     ''' throws. The period ends at StartDate + 6 for weekly timesheets or StartDate + 13 for
     ''' fortnightly ones.
     ''' </summary>
-    Public Function WriteFile(ByVal Form As System.Windows.Forms.Form, ByVal RunningParallel As Boolean, Mappings As clGlobalSettings.clMYOB, ByVal stfUse As clStaff, ByVal ToDirectory As String, ByVal StartDate As Date, ByVal useSubmit As clSubmitted, ByVal Departments As clDepartments, MYOBBatch As String, SiteName As String, SepPayrollForMainSite As String) As Boolean
+    Public Function WriteFile(ByVal Form As System.Windows.Forms.Form, ByVal RunningParallel As Boolean, Mappings As clGlobalSettings.MyobSettings, ByVal stfUse As clStaff, ByVal ToDirectory As String, ByVal StartDate As Date, ByVal useSubmit As clSubmitted, ByVal Departments As clDepartments, MYOBBatch As String, SiteName As String, SepPayrollForMainSite As String) As Boolean
         Dim PayGroup As clGroups.clPayGroup
         Dim outString As String 'Holds the whole file.
         Dim tmpString As String 'Holds the timesheet lines.

@@ -10,8 +10,8 @@ Namespace WelroDex
     ''' Parallel and the Parallel lists are a second, separate set of the same kinds of settings.
     ''' </summary>
     Sub New()
-        Me.MYOB = New clMYOB
-        Me.Parallel = New clMYOB
+        Me.MYOB = New MyobSettings
+        Me.Parallel = New MyobSettings
         Me.StoreMapping = New List(Of clStoreMapping)
         Me.ParallelStoreMapping = New List(Of clStoreMapping)
         Me.Meridian = New List(Of clTranslate)
@@ -151,7 +151,7 @@ Namespace WelroDex
         Public Prefix As String
         Public SiteName As String
     End Class
-    <Serializable()> Public Class clMYOB
+    <Serializable()> Public Class MyobSettings
         Sub New()
             Me.CompanyFiles = New List(Of clCoFile)
             Me.MapPerPayGroup = New List(Of clMapPerPayGroup)
@@ -474,8 +474,8 @@ Namespace WelroDex
     Public StoreMapping As List(Of clStoreMapping)
     Public ParallelStoreMapping As List(Of clStoreMapping)
 
-    Public MYOB As clMYOB
-    Public Parallel As clMYOB
+    Public MYOB As MyobSettings
+    Public Parallel As MyobSettings
 
     Public Roster As clRoster
 
@@ -590,7 +590,7 @@ Namespace WelroDex
 
         Return SiteList
     End Function
-    Public Function GetMeridienLocations(ByVal SiteName As String, ByVal PayrollFormat As enmPayrollFormat, ByVal PayrollSettings As clMYOB) As List(Of clStoreMapping)
+    Public Function GetMeridienLocations(ByVal SiteName As String, ByVal PayrollFormat As enmPayrollFormat, ByVal PayrollSettings As MyobSettings) As List(Of clStoreMapping)
         Dim StoreMap As New List(Of clStoreMapping)
         Select Case PayrollFormat
             Case enmPayrollFormat.MICROPAY_MERIDIAN, enmPayrollFormat.ATTACHE_SINGLE_FILE, enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES

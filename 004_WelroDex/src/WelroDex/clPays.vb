@@ -943,6 +943,17 @@ Partial Public Class clPays
         Public TotalDayWage As List(Of clPays.clDeptDayWage)
 
         ''' <summary>
+        ''' An empty row for this staff member: no splits, clock times or day wages yet.
+        ''' </summary>
+        Public Sub New(ByVal StaffCode As String)
+            Me.StaffCode = StaffCode
+            RosteredSplits = New List(Of clPays.clSplit)
+            PaidSplits = New List(Of clPays.clSplit)
+            ClockTimes = New List(Of clPays.clClock)
+            TotalDayWage = New List(Of clPays.clDeptDayWage)
+        End Sub
+
+        ''' <summary>
         ''' With "" this sums every department. Otherwise it returns the first entry for that
         ''' department, or 0 when there is none. With Bar 120.5 and Kitchen 80, "" gives 200.5 and
         ''' "Kitchen" gives 80.

@@ -691,6 +691,8 @@ Namespace WelroDex
     ''' These are bit flags and can be combined. For example, LEFT Or TOP is 5, and ALL is 15.
     ''' </summary>
     <Flags(), Serializable()> Public Enum enumBorders
+        ' Not set: the cell keeps its default borders.
+        NotSet = -1
         NONE = 0
         LEFT = 1
         RIGHT = 2

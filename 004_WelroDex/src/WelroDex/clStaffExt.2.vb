@@ -280,6 +280,8 @@ Partial Public Class clStaffExt
         End Set
     End Property
 
+    ' Repeats DispName of clStaffExt.3.vb (line 7), which is built with this Get joined to its Set.
+#If False Then
     Public ReadOnly Property DispName(StaffCode As String) As String
         Get
             For pscan As Integer = 0 To Items.Count - 1
@@ -290,6 +292,7 @@ Partial Public Class clStaffExt
             Return ""
         End Get
     End Property
+#End If
 End Class
 
 End Namespace

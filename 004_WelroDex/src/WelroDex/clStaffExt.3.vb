@@ -4,7 +4,15 @@ Partial Public Class clStaffExt
     ''' Set the DispName for a particular Staff record.
     ''' </summary>
     ''' <param name="StaffCode">Staff code for which to set a DispName.</param>
-    Public WriteOnly Property DispName(ByVal StaffCode As String) As String
+    Public Property DispName(ByVal StaffCode As String) As String
+        Get
+            For pscan As Integer = 0 To Items.Count - 1
+                If Items(pscan).Code = StaffCode Then
+                    Return Items(pscan).DispName
+                End If
+            Next
+            Return ""
+        End Get
         Set(ByVal value As String)
             For i As Integer = 0 To Items.Count - 1
                 If (Items(i).Code = StaffCode) Then

@@ -338,6 +338,8 @@ Partial Public Class clStaffExt
 
     End Property
 
+    ' Repeats RateLastTS of clStaffExt.5.vb (line 8), the copy that is built.
+#If False Then
     Public ReadOnly Property RateLastTS(StaffCode As String) As Single
 
         Get
@@ -355,6 +357,7 @@ Partial Public Class clStaffExt
         End Get
 
     End Property
+#End If
 
 End Class
 End Namespace

@@ -239,6 +239,12 @@ Namespace WelroDex
                 Return 0
             End Get
             Set(value As Integer)
+                For i As Integer = 0 To Me.Items.Count - 1
+                    If Me.Items(i).Code = StaffCode Then
+                        Items(i).ShiftLimitPerWeek = value
+                        Exit For
+                    End If
+                Next
             End Set
         End Property
 

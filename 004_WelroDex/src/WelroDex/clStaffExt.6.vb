@@ -313,6 +313,8 @@ Partial Public Class clNonPayroll
         End Property
     End Class
 
+    ' Repeats ShiftLimitPerWeek of clStaffExt.5.vb (line 230), which is built with this Set joined to it.
+#If False Then
     ''' <summary>
     ''' Only the first item whose Code matches is changed, and an unknown StaffCode does nothing.
     ''' ShiftLimitPerWeekSet is left as it was.
@@ -327,6 +329,7 @@ Partial Public Class clNonPayroll
             Next
         End Set
     End Property
+#End If
 
 
     Public Property UseNewPINAlgorithm(StaffCode As String) As Boolean

@@ -51,7 +51,7 @@ Partial Public Class clSubmitted
             ' Only columns that exist in Columns and are named in the pay group are priced. Any
             ' other split column keeps its previous rawBeforeBonus.
             If i < Columns.Count Then
-                Dim StartingPoint As Integer = usePayGroup.IndexOf(Columns(i).Name)
+                Dim StartingPoint As Integer = usePayGroup.IndexOfColumn(Columns(i).Name)
                 If StartingPoint <> -1 Then
                     Dim SplitAmount As Single = ResolveBaseRate(usePayGroup.Columns(StartingPoint), siteCustomisedAward, stfUse(StaffIndex), DateToUseForPayRates, True)
                     ResolveBaseRate(usePayGroup.Columns(StartingPoint), siteCustomisedAward, stfUse(StaffIndex), DateToUseForPayRates, True)

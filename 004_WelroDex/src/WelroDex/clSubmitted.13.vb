@@ -29,14 +29,14 @@ Partial Public Class clSubmitted
         With GarviDex.Sites(RowIndex)
             ' Holidays are read only after the switch succeeds; otherwise both lists are left
             ' unchanged.
-            If SiteDialogs.Instance2.SwitchToSite(Nothing, .Server & "\", GetPathValue(Paths, .Server & "\", .SiteName), .SiteName, .Password, False) Then
+            If StartupHelpers.StartupTasks.ConnectToSite(Nothing, .Server & "\", GetPathValue(Paths, .Server & "\", .SiteName), .SiteName, .Password, False) Then
                 ' This will look to the web service to see if there are changes that are not yet in the application
                 ' If not, just read the local copy
                 _comodSerialise.ReadPubHols(Nothing, "", False, True, False, PublicHols, True, True)
 
                 _comodSerialise.ReadLocalPubHols(Nothing, False, True, False, LocalHols, True, True)
 
-                SiteDialogs.Instance2.ShowNoMainSite(Nothing, True, False)
+                StartupHelpers.StartupTasks.ShowNoMainSite(Nothing, True, False)
             End If
         End With
 

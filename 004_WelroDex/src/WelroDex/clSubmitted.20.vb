@@ -373,6 +373,13 @@ Partial Public Class clSubmitted
             Return mCount
         End Function
 
+        Friend Shared Function IsTimeGreaterThan(ByVal first As Object, ByVal second As Object) As Boolean
+            Return Global.Availability.Dialogs.AvailabilityForm.IsTimeGreaterThan(first, second)
+        End Function
+
+        Friend Shared Function SubtractMinutesFromTime(ByVal a As Object, ByVal Minutes As Integer) As Object
+            Return Global.WelroDex.RosterStripAPIv1_0.SubtractMinutesFromTime(a, Minutes)
+        End Function
     End Class
 
 End Class

@@ -3,8 +3,11 @@ Imports System.Xml.Serialization
 Namespace WelroDex
 Partial Public Class clSubmitted
 
+  ' Repeats the Staff field of clSubmitted.vb (line 35), the copy that is built.
+#If False Then
   <XmlElement(Namespace:="StaffNS")>
   Public Staff As clStaff
+#End If
 
   Public Function GetAPIAccrualInfo(ByVal staffCode As String, ByVal staffStartDateSet As Boolean, ByVal staffStartDate As Date, ByVal staffState As ObsaTo.Core.State,
     ByVal staffAvgWeeklyHrs As Single, ByVal payUse As clGroups.clPayGroup, ByVal payGroupName As String, ByVal accrual As clGroups.clAccrual,

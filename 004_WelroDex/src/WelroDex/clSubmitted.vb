@@ -208,5 +208,32 @@ Partial Public Class clSubmitted
         Return HourlyCosts(DayIndex, ByDepartment)
     End Function
 
+    Friend Shared Function CountStrings(ByVal a As Object) As Integer
+        Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.CountStrings(a)
+    End Function
+
+    Friend Shared Function GetOverlapMinutes(ByVal a As Object, ByVal b As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.GetOverlapMinutes(a, b)
+    End Function
+
+    Friend Shared Function GetSplitBreakDifferential(ByVal a As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.GetSplitBreakDifferential(a)
+    End Function
+
+    Friend Shared Function IndexOfAllowance(ByVal a As Object, ByVal b As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.IndexOfAllowance(a, b)
+    End Function
+
+    Friend Shared Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Shared Function GetPeriodCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clPeriod)).Count
+    End Function
+
+    Friend Shared Function GetPubHolCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clPubHols.Entry)).Count
+    End Function
 End Class
 End Namespace

@@ -32,6 +32,14 @@ Namespace WelroDex
     End Sub
 
     ''' <summary>
+    ''' The time of Moment counted from midnight of BaseDate, the reverse of ToDate: the next day's
+    ''' 01:30 gives 25:30.
+    ''' </summary>
+    Public Sub New(ByVal BaseDate As Date, ByVal Moment As Date)
+        Me.MinutesSinceMidnight = CInt(Math.Floor((Moment - BaseDate.Date).TotalMinutes))
+    End Sub
+
+    ''' <summary>
     ''' Compares total minutes, so times on later days sort after earlier ones.
     ''' </summary>
     Public Function CompareTo(ByVal Compare As clTime) As Integer

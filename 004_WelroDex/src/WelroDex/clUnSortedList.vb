@@ -74,7 +74,7 @@ Namespace WelroDex
     ''' <param name="Key">Key to Get Value from</param>
     ''' <value>Value to set to value of Key</value>
     ''' <returns>Value of Type ValueType corresponding to the Key</returns>
-    Public Property Item(ByVal Key As T) As ValueType
+    Default Public Property Item(ByVal Key As T) As ValueType
         Get
             Dim intIndex As Long = KeyList.IndexOf(Key)
             If intIndex >= 0 Then Return ValueList.Item(CInt(intIndex))

@@ -796,6 +796,71 @@ Namespace WelroDex
         Public IsKeyField As Boolean = False
         Public UseDbType As SqlDbType
 
+        Public Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' A column named by its table: DbFieldName, a default value, its type, whether it must be
+        ''' filled, is part of the key, is the identity or is computed, and its database type (a
+        ''' DbType or a SqlDbType).
+        ''' </summary>
+        Public Sub New(ByVal Name As String, ByVal DbFieldName As String, ByVal DefaultValue As Object, ByVal FieldType As myFieldTypes,
+                       ByVal Mandatory As Boolean, ByVal IsKeyField As Boolean, ByVal IsIdentity As Boolean, ByVal IsComputed As Boolean, ByVal DbType As Object)
+            Me.Name = Name
+            Me.DbFieldName = DbFieldName
+            Me.DefaultValue = DefaultValue
+            Me.FieldType = FieldType
+            Me.Mandatory = Mandatory
+            Me.IsKeyField = IsKeyField
+            Me.IsIdentity = IsIdentity
+            Me.IsComputed = IsComputed
+            SetDbType(DbType)
+        End Sub
+
+        ''' <summary>
+        ''' A column whose database name is its name, with a default value, its type and a display
+        ''' format, then optionally, in order, the flags Mandatory, IsKeyField, IsIdentity and
+        ''' IsComputed, the database type and AllowNulls. A DbType or SqlDbType given in any of the
+        ''' later places is taken as the database type.
+        ''' </summary>
+        Public Sub New(ByVal Name As String, ByVal DefaultValue As Object, ByVal FieldType As myFieldTypes, Optional ByVal DisplayFormat As String = "",
+                       Optional ByVal Mandatory As Object = Nothing, Optional ByVal IsKeyField As Object = Nothing, Optional ByVal IsIdentity As Object = Nothing,
+                       Optional ByVal IsComputed As Object = Nothing, Optional ByVal DbType As Object = Nothing, Optional ByVal AllowNulls As Object = Nothing)
+            Me.Name = Name
+            Me.DbFieldName = Name
+            Me.DefaultValue = DefaultValue
+            Me.FieldType = FieldType
+            Me.DisplayFormat = If(DisplayFormat, "")
+            Dim flags() As Object = {Mandatory, IsKeyField, IsIdentity, IsComputed, DbType, AllowNulls}
+            For i As Integer = 0 To flags.Length - 1
+                If flags(i) Is Nothing Then Continue For
+                If TypeOf flags(i) Is System.Data.DbType OrElse TypeOf flags(i) Is SqlDbType Then
+                    SetDbType(flags(i))
+                ElseIf TypeOf flags(i) Is Boolean Then
+                    Select Case i
+                        Case 0 : Me.Mandatory = CBool(flags(i))
+                        Case 1 : Me.IsKeyField = CBool(flags(i))
+                        Case 2 : Me.IsIdentity = CBool(flags(i))
+                        Case 3 : Me.IsComputed = CBool(flags(i))
+                        Case 5 : Me.AllowNulls = CBool(flags(i))
+                    End Select
+                End If
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Takes a SqlDbType as it is, and a DbType as the SqlDbType a SqlParameter gives it.
+        ''' </summary>
+        Private Sub SetDbType(ByVal DbType As Object)
+            If TypeOf DbType Is SqlDbType Then
+                UseDbType = CType(DbType, SqlDbType)
+            ElseIf TypeOf DbType Is System.Data.DbType Then
+                Dim p As New SqlParameter
+                p.DbType = CType(DbType, System.Data.DbType)
+                UseDbType = p.SqlDbType
+            End If
+        End Sub
+
         Public ReadOnly Property SafeDbFieldName() As String
             Get
                 Dim sName As String

@@ -46,7 +46,7 @@ Namespace WelroDex
 
                         IsValidSiteCode(sTempSite)
 
-                        mPayLevels = _comodMain.Clone(sSite.PayLevels)
+                        mPayLevels = _comodMain.Clone(sSite.Site_Pay_Levels_V1())
 
                         oSelectedPayGroups = CType(GetActivePayGroups(_comodMain.Clone(CType(GetSitePayGroups(sSite, Me), ObsaTo.Core.PayGroups)), GetNow()), ObsaTo.Core.PayGroup)
 

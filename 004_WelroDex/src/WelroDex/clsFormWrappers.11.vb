@@ -9,11 +9,11 @@ Namespace WelroDex
 Partial Public Class clsFormWrappers
 #Region " Reports "
     Partial Public Class frmRGEntitlements
-        Inherits WelroDex.clsFormWrappers.frmRGStaffList
+        Inherits frmRGStaffList
     End Class
 
     Partial Public Class frmRGHourlyStaffCosts
-        Inherits WelroDex.clsFormWrappers.frmRGRosteredHours
+        Inherits frmRGRosteredHours
 #Region " Private Declarations - For Reuse "
         Private GroupsByKey As SortedList(Of String, clGroups)
         Private LeaveRolesByKey As SortedList(Of String, List(Of String))
@@ -211,7 +211,7 @@ Partial Public Class clsFormWrappers
                     If Not String.IsNullOrEmpty(site) Then
 
                         lstLogins = dirSites.Site_LeaveRoles(Me)
-                        grp = dirSites.Site_Groups(Me)
+                        grp = dirSites.Site_Groups_V1(Me)
 
                         'Obtain Departments including the user into the collection
                         dirSites.Site_PayGroups(Me)
@@ -244,6 +244,21 @@ Partial Public Class clsFormWrappers
         End Sub
 #End Region
 
+        Friend Shared Function LookupText(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function AdjustForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+            Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.AdjustForDummySites(siteFiles, value)
+        End Function
+
+        Friend Shared Function GetDayByDate(ByVal days As Object, ByVal day As Date) As Object
+            Return Global.CompilerShims.RosterHelpers.GetDayByDate(days, day)
+        End Function
+
+        Friend Shared Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+            Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
+        End Function
     End Class
 #End Region
 End Class

@@ -49,6 +49,21 @@ Partial Public Class clsFormWrappers
             dr(ts) += Count
         End Sub
 
+        Friend Shared Sub SetColumnVisible5(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, clGRidActions.ClColumnProperties).Visible = value
+        End Sub
+
+        Friend Shared Sub SetColumnIsPrivate(ByVal target As Object, ByVal value As Boolean)
+            Global.WelroDex.frmRGReallocatedHours.SetColumnIsPrivate(target, value)
+        End Sub
+
+        Friend Shared Function GetTimesRadio(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGHourlyStaffCosts).rdTimes
+        End Function
+
+        Friend Shared Sub SetFilterRow5(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, FlexGroupControl).FilterRow = value
+        End Sub
     End Class
 
     Partial Public Class frmRGAvgHourlyStaffCosts
@@ -65,6 +80,81 @@ Partial Public Class clsFormWrappers
 
         End Sub
 
+        Friend Shared Function LookupString(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function GetDayByDate(ByVal days As Object, ByVal day As Date) As Object
+            Return Global.CompilerShims.RosterHelpers.GetDayByDate(days, day)
+        End Function
+
+        Friend Shared Function GetFilterText(ByVal staffSelection As Object) As Object
+            Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetFilterText(staffSelection)
+        End Function
+
+        Friend Shared Function GetSiteGroups(ByVal siteFiles As Object, ByVal frm As Object) As Object
+            Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetSiteGroups(siteFiles, frm)
+        End Function
+
+        Friend Shared Function GetTimesheetStartDate(ByVal timesheet As Object) As Date
+            Return Global.WelroDex.clsSiteFiles.GetTimesheetStartDate(timesheet)
+        End Function
+
+        Friend Shared Function IsEmployeeInAllowedDepts(ByVal siteFiles As Object, ByVal staff As Object) As Boolean
+            Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsEmployeeInAllowedDepts(siteFiles, staff)
+        End Function
+
+        Friend Shared Sub SetShowGroups(ByVal groupControl As Object, ByVal Value As Boolean)
+            Global.WelroDex.frmRGMultiSiteTimeSheet.SetShowGroups(groupControl, Value)
+        End Sub
+
+        Friend Shared Function GetPickerValue(ByVal target As Object) As Date
+            Return DirectCast(target, DateTimePicker).Value
+        End Function
+
+        Friend Shared Function GetReportAsSubsitesCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
+        End Function
+
+        Friend Shared Function GetReportGroup2(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGAvgHourlyStaffCosts).ReportGroup
+        End Function
+
+        Friend Shared Function GetShowByDeptCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGAvgHourlyStaffCosts).chkshowbyDept
+        End Function
+
+        Friend Shared Function GetShowNamesTab(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGAvgHourlyStaffCosts).tpShowNames
+        End Function
+
+        Friend Shared Function GetShowSplitDeptCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGAvgHourlyStaffCosts).chkShowSplitDept
+        End Function
+
+        Friend Shared Function GetStartPicker(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpStart
+        End Function
+
+        Friend Shared Function GetUsingStaffFilter(ByVal target As Object) As Boolean
+            Return DirectCast(target, frmRGStaffSelection).UsingStaffFilter
+        End Function
+
+        Friend Shared Sub SetAllowFiltering(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, C1.Win.C1FlexGrid.C1FlexGrid).AllowFiltering = value
+        End Sub
+
+        Friend Shared Sub SetAllowSorting(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, FlexGroupControl).AllowSorting = value
+        End Sub
+
+        Friend Shared Sub SetFilterRow2(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, FlexGroupControl).FilterRow = value
+        End Sub
+
+        Friend Shared Sub SetSinglePeriodSelect(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, frmRGDateRangeOrPeriodSelection).SinglePeriodSelect = value
+        End Sub
     End Class
 
 

@@ -180,6 +180,34 @@ Namespace WelroDex
             End Sub
 
 #End Region
+
+            Friend Shared Function GetSiteName(ByVal siteFiles As Object) As Object
+                Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteName(siteFiles)
+            End Function
+
+            Friend Shared Function GetSiteStaffList(ByVal siteFiles As Object) As Object
+                Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteStaffList(siteFiles)
+            End Function
+
+            Friend Shared Sub SetShowGroups(ByVal groupControl As Object, ByVal Value As Boolean)
+                Global.WelroDex.frmRGMultiSiteTimeSheet.SetShowGroups(groupControl, Value)
+            End Sub
+
+            Friend Shared Function GetIncludeIncompleteCheckBox(ByVal target As Object) As Object
+                Return DirectCast(target, frmRGConfirmedDays).chkIncludeIncompleteTS
+            End Function
+
+            Friend Shared Function GetReportGroup4(ByVal target As Object) As Object
+                Return DirectCast(target, frmRGConfirmedDays).ReportGroup
+            End Function
+
+            Friend Shared Sub SetColumnGroupBy4(ByVal target As Object, ByVal value As Boolean)
+                DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
+            End Sub
+
+            Friend Shared Sub SetColumnPageBreak4(ByVal target As Object, ByVal value As Boolean)
+                DirectCast(target, clGRidActions.ClColumnProperties).PageBreak = value
+            End Sub
         End Class
     End Class
 End Namespace

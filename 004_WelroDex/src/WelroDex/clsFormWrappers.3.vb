@@ -310,6 +310,41 @@ Partial Public Class clsFormWrappers
             DoTotals()
         End Sub
 
+        Friend Shared Function GetIndexedValue(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function GetStaffRecord(ByVal siteFiles As Object, ByVal staffCode As Object) As Object
+            Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetStaffRecord(siteFiles, staffCode)
+        End Function
+
+        Friend Shared Function GetUniqueItem(ByVal items As Object, ByVal index As Integer) As Object
+            Return Global.CompilerShims.RosterHelpers.GetUniqueItem(items, index)
+        End Function
+
+        Friend Shared Sub SetPageBreak(ByVal columnProperties As Object, ByVal value As Boolean)
+            Global.WelroDex.frmRGMultiSiteTimeSheet.SetPageBreak(columnProperties, value)
+        End Sub
+
+        Friend Shared Function GetReportGroup8(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGRosterHoursRENNEVEL).ReportGroup
+        End Function
+
+        Friend Shared Function GetTimesControl(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGRosterHoursRENNEVEL).rdTimes
+        End Function
+
+        Friend Shared Sub SetAllowFiltering(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, C1.Win.C1FlexGrid.C1FlexGrid).AllowFiltering = value
+        End Sub
+
+        Friend Shared Sub SetNumericAction4(ByVal target As Object, ByVal value As clGRidActions.ClColumnProperties.ecolNumericActions)
+            DirectCast(target, clGRidActions.ClColumnProperties).NumericAction = value
+        End Sub
+
+        Friend Shared Sub SetVisible4(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, Control).Visible = value
+        End Sub
     End Class
 
 

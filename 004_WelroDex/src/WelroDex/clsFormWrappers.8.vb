@@ -132,6 +132,65 @@ Partial Public Class clsFormWrappers
         End Sub
 #End Region
 
+        Friend Shared Function GetResourceString5(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function GetTypeHandleFromToken6(ByVal token As Integer) As RuntimeTypeHandle
+            Return Global.Generated.ModuleTokenResolver.GetTypeHandleByToken(token)
+        End Function
+
+        Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+            Return Global.App.RosterHelpers.ConcatStrings(first, second)
+        End Function
+
+        Friend Shared Function GetColumns(ByVal table As Object) As Object
+            Return Global.CompilerShims.RosterHelpers.GetColumns(table)
+        End Function
+
+        Friend Shared Function CompareStrings9(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+            Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+        End Function
+
+        Friend Shared Function GetDept(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chkDept
+        End Function
+
+        Friend Shared Function GetIncludeIncompleteTS(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chkIncludeIncompleteTS
+        End Function
+
+        Friend Shared Function GetIncludePayrollStaff(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chkIncludePayrollStaff
+        End Function
+
+        Friend Shared Function GetListCount2(ByVal list As Object) As Integer
+            Return Global.App.RosterHelpers.GetListCount(list)
+        End Function
+
+        Friend Shared Function GetNonPayrollStaff(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chkNonPayrollStaff
+        End Function
+
+        Friend Shared Function GetNonTerminated(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chknonterminated
+        End Function
+
+        Friend Shared Function GetRole(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chkRole
+        End Function
+
+        Friend Shared Function GetShowPaidValues(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chkShowPaidValues
+        End Function
+
+        Friend Shared Function GetShowTerminated(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGIsuzujobCosting).chkShowTerminated
+        End Function
+
+        Friend Shared Sub SetChecked3(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, CheckBox).Checked = value
+        End Sub
     End Class
 End Class
 End Namespace

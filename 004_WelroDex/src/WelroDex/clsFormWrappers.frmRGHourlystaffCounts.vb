@@ -91,7 +91,7 @@ Partial Public Class clsFormWrappers
 
                         If AdjustRosters Then
                             For RosterCount As Integer = 0 To RosterList.Count - 1
-                                RosterList(RosterCount) = ComSiteFiles.AdjustForDummySites(RosterList(RosterCount))
+                                RosterList(RosterCount) = ComSiteFiles.AdjustForDummysites_FromCentralised(RosterList(RosterCount))
                             Next
                         End If
 

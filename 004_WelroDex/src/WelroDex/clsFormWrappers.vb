@@ -29,6 +29,9 @@ Partial Public Class clsFormWrappers
             AddHandler ReportReady, AddressOf StripNoTimes
         End Sub
 
+        Friend Shared Function RestrictsDepartments(ByVal siteFiles As Object) As Boolean
+            Return Global.WelroDex.frmRGMultiSiteTimeSheet.RestrictsDepartments(siteFiles)
+        End Function
     End Class
 
 End Class

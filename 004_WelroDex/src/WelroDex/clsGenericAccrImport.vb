@@ -5,7 +5,9 @@ Namespace WelroDex
 ''' Holds the local accrual-import layout types and delegates the actual file import to
 ''' BridaToAPIv2_0.Core.Accruals.ImportAccrualsFile.
 ''' </summary>
-Public Class clsGenericAccrImport
+Partial Public Class clsGenericAccrImport
+    ' Repeats clsFileMapping and ColCodePair of clsGenericAccrImport.12.vb (lines 24 and 83), the copies that are built.
+#If False Then
     Public Class clsFileMapping
         ''' <summary>
         ''' Values are carried across to the Core mappings as their underlying numbers, so the
@@ -49,6 +51,7 @@ Public Class clsGenericAccrImport
         Public DesignerButtonText As String
 
     End Class
+#End If
 
     Public ProfileName As String
     Public Class clsImportLayout
@@ -74,5 +77,48 @@ Public Class clsGenericAccrImport
         BridaToAPIv2_0.Core.Accruals.ImportAccrualsFile(Layout, FileName, ForSite, CommonData, sTABSLongNameOFCallingSite)
     End Sub
 
+    Friend Shared Sub DeleteFile(ByVal path As Object)
+        Global.CompilerShims.RosterHelpers.DeleteFile(path)
+    End Sub
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetTextLength(ByVal text As Object) As Integer
+        Return Global.WelroDex.clsSiteFiles.GetTextLength(text)
+    End Function
+
+    Friend Shared Function GetXmlNodeValue(ByVal node As Object) As Object
+        Return Global.WelroDex.Xero.modXero.GetXmlNodeValue(node)
+    End Function
+
+    Friend Shared Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Shared Function ParseDate(ByVal a As Object) As Date
+        Return Global.RosterPrinting2.RosterPrintHelper.ParseDate(a)
+    End Function
+
+    Friend Shared Function ReplaceText(ByVal text As Object, ByVal oldValue As Object, ByVal newValue As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ReplaceText(text, oldValue, newValue)
+    End Function
+
+    Friend Shared Function GetExceptionMessage(ByVal target As Object) As Object
+        Return DirectCast(target, Exception).Message
+    End Function
+
+    Friend Shared Function GetXmlChildNodes(ByVal target As Object) As Object
+        Return DirectCast(target, Xml.XmlNode).ChildNodes
+    End Function
+
+    Friend Shared Function GetXmlInnerText(ByVal target As Object) As Object
+        Return DirectCast(target, Xml.XmlNode).InnerText
+    End Function
+
+    Friend Shared Function GetXmlNodeListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, Xml.XmlNodeList).Count
+    End Function
 End Class
 End Namespace

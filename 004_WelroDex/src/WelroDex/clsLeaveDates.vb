@@ -10,6 +10,15 @@ Public Class clsLeaveDates
         Public DeleteThisDate As Boolean
         Public ReqId As Int64
         Public leaveShift As modSubmitted.clShiftStruct
+
+        ''' <summary>
+        ''' A day of leave for a staff member, with the leave shift of that day.
+        ''' </summary>
+        Public Sub New(ByVal StaffCode As String, ByVal DateOfLeave As Date, ByVal LeaveShift As modSubmitted.clShiftStruct)
+            Me.staffCode = StaffCode
+            Me.dateOfLeave = DateOfLeave
+            Me.leaveShift = LeaveShift
+        End Sub
         Public ReadOnly Property getStaffCode As String
             Get
                 Return staffCode

@@ -51,7 +51,7 @@ Public Class clsLeaveHandler
     ''' callers show them with ShowAnyMsgs.
     ''' </summary>
     Public Sub PopulateLeave(ByVal Form As System.Windows.Forms.Form, ByVal RosterType As modEnums.enumRosterType, Optional ByVal FromEndOfDay As Boolean = False)
-        If RosterType = modEnums.enumRosterType.API Then
+        If RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
             PopulateLeaveAPI()
         End If
     End Sub
@@ -158,11 +158,11 @@ Public Class clsLeaveHandler
                                     thisDay.Shifts(ShiftNumber).Splits.Clear()
                                     Dim ClearedMsg As String = StringTable.StringTable.GetMessageText(643966)
                                     ClearedMsg &= leaveDate.getDateOfLeave.ToString(StringTable.StringTable.GetMessageText(217818))
-                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CodeNameFormatter.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), ClearedMsg)
+                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CurrentStaff.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), ClearedMsg)
                                 Else
                                     Dim LeaveMsg As String = StringTable.StringTable.GetMessageText(644084)
                                     LeaveMsg &= leaveDate.getDateOfLeave.ToString(StringTable.StringTable.GetMessageText(217818))
-                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CodeNameFormatter.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), LeaveMsg)
+                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CurrentStaff.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), LeaveMsg)
                                 End If
 
                                 For Each leaveSplit As clRoster.clSplit In leaveDate.getLeaveShiftStruct.ContainedSplits
@@ -273,11 +273,11 @@ Public Class clsLeaveHandler
                                     thisDay.Shifts(ShiftNumber).Splits.Clear()
                                     Dim ClearedMsg As String = StringTable.StringTable.GetMessageText(643966)
                                     ClearedMsg &= leaveDate.getDateOfLeave.ToString(StringTable.StringTable.GetMessageText(217818))
-                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CodeNameFormatter.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), ClearedMsg)
+                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CurrentStaff.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), ClearedMsg)
                                 Else
                                     Dim LeaveMsg As String = StringTable.StringTable.GetMessageText(644084)
                                     LeaveMsg &= leaveDate.getDateOfLeave.ToString(StringTable.StringTable.GetMessageText(217818))
-                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CodeNameFormatter.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), LeaveMsg)
+                                    Me.AddMsg(thisDay.Shifts(ShiftNumber).StaffCode, App.RosterHelpers.CurrentStaff.FullNameFromCode(thisDay.Shifts(ShiftNumber).StaffCode, False, False, False, False), LeaveMsg)
                                 End If
 
                                 For Each leaveSplit As clRoster.clSplit In leaveDate.getLeaveShiftStruct.ContainedSplits
@@ -459,11 +459,11 @@ Public Class clsLeaveHandler
                                     Row.Splits.Clear()
                                     Dim ClearedMsg As String = StringTable.StringTable.GetMessageText(643966)
                                     ClearedMsg &= leaveDate.getDateOfLeave.ToString(StringTable.StringTable.GetMessageText(217818))
-                                    Me.AddMsg(Row.StaffCode, App.RosterHelpers.CodeNameFormatter.FullNameFromCode(Row.StaffCode, False, False, False, False), ClearedMsg)
+                                    Me.AddMsg(Row.StaffCode, App.RosterHelpers.CurrentStaff.FullNameFromCode(Row.StaffCode, False, False, False, False), ClearedMsg)
                                 Else
                                     Dim LeaveMsg As String = StringTable.StringTable.GetMessageText(644084)
                                     LeaveMsg &= leaveDate.getDateOfLeave.ToString(StringTable.StringTable.GetMessageText(217818))
-                                    Me.AddMsg(Row.StaffCode, App.RosterHelpers.CodeNameFormatter.FullNameFromCode(Row.StaffCode, False, False, False, False), LeaveMsg)
+                                    Me.AddMsg(Row.StaffCode, App.RosterHelpers.CurrentStaff.FullNameFromCode(Row.StaffCode, False, False, False, False), LeaveMsg)
                                 End If
 
                                 For Each leaveSplit As clRoster.clSplit In leaveDate.getLeaveShiftStruct.ContainedSplits

@@ -264,8 +264,8 @@ Partial Public Class clsSiteFiles
             If LeaveCache Is Nothing Then
                 Call _GetLeaveBookings_ForSite(FromDate, ToDate)
             End If
-            FunctionCacheOne.ParameterValue("FromDate") = FromDate
-            FunctionCacheOne.ParameterValue("ToDate") = ToDate
+            FunctionCacheOne.Params("FromDate") = FromDate
+            FunctionCacheOne.Params("ToDate") = ToDate
             FunctionCacheOne.FunctionResult = LeaveCache
             rv = Clone(LeaveCache)
         Else

@@ -15,6 +15,47 @@ Partial Public Class clsSiteFiles
 
     Partial Public Class clCachedFunctionValues
 
+        ''' <summary>
+        ''' The parameters by position, in the order CacheDirty compares them; Count is the number
+        ''' of parameters the cache was made for.
+        ''' </summary>
+        Public ReadOnly Property CacheParameters As ParameterSlots
+            Get
+                Return New ParameterSlots(Me)
+            End Get
+        End Property
+
+        <Serializable()>
+        Public Class ParameterSlots
+            Private ReadOnly mOwner As clCachedFunctionValues
+
+            Public Sub New(ByVal Owner As clCachedFunctionValues)
+                mOwner = Owner
+            End Sub
+
+            Public ReadOnly Property Count As Integer
+                Get
+                    Return mOwner.mNoParams
+                End Get
+            End Property
+
+            ''' <summary>
+            ''' Slot Index is the parameter named by its position; setting it first makes the slots
+            ''' before it, so positions stay in order.
+            ''' </summary>
+            Default Public Property Item(ByVal Index As Integer) As Object
+                Get
+                    Return mOwner(CStr(Index))
+                End Get
+                Set(ByVal value As Object)
+                    For i As Integer = 0 To Index - 1
+                        If Not mOwner.mFunctionParams.ContainsKey(CStr(i)) Then mOwner(CStr(i)) = Nothing
+                    Next
+                    mOwner(CStr(Index)) = value
+                End Set
+            End Property
+        End Class
+
     End Class
 
 #Region "File Name constants"

@@ -410,6 +410,57 @@ Partial Public Class clsSiteFiles
         Return UserSettingsData
     End Function
 
+    Friend Shared Function LookupFunctionValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ResolveTypeHandle(ByVal token As Integer) As RuntimeTypeHandle
+        Return Global.Generated.ModuleTokenResolver.GetTypeHandleByToken(token)
+    End Function
+
+    Friend Shared Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function GetCurrentTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetListCount(ByVal list As Object) As Integer
+        Return Global.App.RosterHelpers.GetListCount(list)
+    End Function
+
+    Friend Shared Function ToStringValue(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToStringValue(text)
+    End Function
+
+    Friend Shared Function TrimString(ByVal text As Object) As Object
+        Return Global.WelroDex.frmSMSSend.TrimString(text)
+    End Function
+
+    Friend Shared Function GetFunctionResult(ByVal target As Object) As Object
+        Return DirectCast(target, clCachedFunctionValues).FunctionResult
+    End Function
+
+    Friend Shared Function GetStaffItemCode(ByVal target As Object) As Object
+        Return DirectCast(target, ObsaTo.Core.StaffListItem).Code
+    End Function
+
+    Friend Shared Function GetUniqueListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, ObsaTo.Core.APIUnorderedUniqueList(Of String)).Count
+    End Function
+
+    Friend Shared Sub SetFunctionResult(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, clCachedFunctionValues).FunctionResult = DirectCast(value, Object)
+    End Sub
+
+    Friend Shared Function GetSiteCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of ObsaTo.Core.Site)).Count
+    End Function
 End Class
 
 End Namespace

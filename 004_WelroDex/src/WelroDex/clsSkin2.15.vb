@@ -30,6 +30,8 @@ Partial Public Class clsSkin2
 
         End Sub
 
+        ' Repeats SkinRenderer.OnRenderItemText of clsSkin2.14.vb (line 216), the copy that is built.
+#If False Then
         Protected Overrides Sub OnRenderItemText(ByVal e As ToolStripItemTextRenderEventArgs)
             Dim si As ToolStripItem
             si = e.Item
@@ -39,6 +41,7 @@ Partial Public Class clsSkin2
             si.ForeColor = Color.Yellow
             MyBase.OnRenderItemText(e)
         End Sub
+#End If
     End Class
 
     Partial Public Class HlsColor

@@ -214,6 +214,30 @@ Partial Public Class clsSkin2
 
     Public Sub SkinFormPlain()
     End Sub
+
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetFormForeColor(ByVal target As Object) As Color
+        Return DirectCast(target, clThemeColorRanges).FormForeColor
+    End Function
+
+    Friend Shared Function GetFormTitleForeColor(ByVal target As Object) As Color
+        Return DirectCast(target, clThemeColorRanges).FormTitleForeColor
+    End Function
+
+    Friend Shared Function GetHeaderLabel(ByVal target As Object) As Object
+        Return DirectCast(target, ImageCardControl).lblHeader
+    End Function
+
+    Friend Shared Function GetHolderPanel(ByVal target As Object) As Object
+        Return DirectCast(target, ImageCardControl).pnlholder
+    End Function
+
+    Friend Shared Function GetMemberName(ByVal target As Object) As Object
+        Return DirectCast(target, Reflection.MemberInfo).Name
+    End Function
 End Class
 
 End Namespace

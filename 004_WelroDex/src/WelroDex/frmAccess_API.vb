@@ -72,5 +72,24 @@ Partial Public Class frmAccess_API
         End Try
     End Sub
 
+    Friend Shared Function GetChangeEmailButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmAccess_API).btnChangeEmail
+    End Function
+
+    Friend Shared Function GetDeleteUserButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmAccess_API).btnDeleteUser
+    End Function
+
+    Friend Shared Function GetUserName(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).UserName
+    End Function
+
+    Friend Shared Function GetUsersComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmAccess_API).cboUsers
+    End Function
+
+    Friend Shared Sub SetColWidthIsPercentage(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid).usrColWidthIsPercentage = value
+    End Sub
 End Class
 End Namespace

@@ -63,5 +63,152 @@ Partial Public Class frmAccrualImportLayout
         End Try
     End Sub
 
+    Friend Shared Function GetResourceByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub BringControlToFront(ByVal control As Object)
+        Global.Availability.Dialogs.AvailabilityForm.BringControlToFront(control)
+    End Sub
+
+    Friend Shared Function ContainsText(ByVal text As Object, ByVal search As Object) As Boolean
+        Return Global.WelroDex.clsSiteFiles.ContainsText(text, search)
+    End Function
+
+    Friend Shared Function GetGridCellValue(ByVal grid As Object, ByVal row As Integer, ByVal columnName As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetGridCellValue(grid, row, columnName)
+    End Function
+
+    Friend Shared Function GetGridStyles(ByVal grid As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetGridStyles(grid)
+    End Function
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Function LateGetMember(ByVal target As Object, ByVal targetType As Type, ByVal memberName As Object, ByVal arguments As Object, ByVal argumentNames As Object, ByVal typeArguments As Object, ByVal copyBack As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.LateGetMember(target, targetType, memberName, arguments, argumentNames, typeArguments, copyBack)
+    End Function
+
+    Friend Shared Sub SetColumnWidth(ByVal a As Object, ByVal b As Integer)
+        Global.RosterPrinting2.RosterPrintHelper.SetColumnWidth(a, b)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlParent(ByVal control As Object, ByVal parent As Object)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlParent(control, parent)
+    End Sub
+
+    Friend Shared Function StartsWithText(ByVal a As Object, ByVal b As Object) As Boolean
+        Return Global.WelroDex.RosterStripAPIv1_0.StartsWithText(a, b)
+    End Function
+
+    Friend Shared Function ToStringValue(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToStringValue(text)
+    End Function
+
+    Friend Shared Function ToUpperCase(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToUpperCase(text)
+    End Function
+
+    Friend Shared Function GetAccrualAcrossRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmAccrualImportLayout).AccrualAcrossRadioButton
+    End Function
+
+    Friend Shared Function GetCols(ByVal target As Object) As Object
+        Return DirectCast(target, C1FlexGridBase).Cols
+    End Function
+
+    Friend Shared Function GetControlLeft(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Left
+    End Function
+
+    Friend Shared Function GetControlMargin(ByVal target As Object) As Padding
+        Return DirectCast(target, Control).Margin
+    End Function
+
+    Friend Shared Function GetControlName(ByVal target As Object) As Object
+        Return DirectCast(target, Control).Name
+    End Function
+
+    Friend Shared Function GetControlPadding(ByVal target As Object) As Padding
+        Return DirectCast(target, Control).Padding
+    End Function
+
+    Friend Shared Function GetControlParent(ByVal target As Object) As Object
+        Return DirectCast(target, Control).Parent
+    End Function
+
+    Friend Shared Function GetControlTop(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Top
+    End Function
+
+    Friend Shared Function GetFGreFileView(ByVal target As Object) As Object
+        Return DirectCast(target, frmAccrualImportLayout).fGreFileView
+    End Function
+
+    Friend Shared Function GetGridCol(ByVal target As Object) As Integer
+        Return DirectCast(target, C1FlexGridBase).Col
+    End Function
+
+    Friend Shared Function GetGridRow(ByVal target As Object) As Integer
+        Return DirectCast(target, C1FlexGridBase).Row
+    End Function
+
+    Friend Shared Function GetImageHeight(ByVal target As Object) As Integer
+        Return DirectCast(target, Image).Height
+    End Function
+
+    Friend Shared Function GetImageWidth(ByVal target As Object) As Integer
+        Return DirectCast(target, Image).Width
+    End Function
+
+    Friend Shared Function GetMouseX(ByVal target As Object) As Integer
+        Return DirectCast(target, MouseEventArgs).X
+    End Function
+
+    Friend Shared Function GetMouseY(ByVal target As Object) As Integer
+        Return DirectCast(target, MouseEventArgs).Y
+    End Function
+
+    Friend Shared Function GetRdDataDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmAccrualImportLayout).rdDataDown
+    End Function
+
+    Friend Shared Sub SetCellBackColor(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, CellStyle).BackColor = value
+    End Sub
+
+    Friend Shared Sub SetCellForeColor(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, CellStyle).ForeColor = value
+    End Sub
+
+    Friend Shared Sub SetCellImageAlign(ByVal target As Object, ByVal value As ImageAlignEnum)
+        DirectCast(target, CellStyle).ImageAlign = value
+    End Sub
+
+    Friend Shared Sub SetControlLeft(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, Control).Left = value
+    End Sub
+
+    Friend Shared Sub SetCursor(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Control).Cursor = DirectCast(value, Cursor)
+    End Sub
+
+    Friend Shared Function GetColumnWidth(ByVal target As Object) As Integer
+        Return DirectCast(target, Column).Width
+    End Function
+
+    Friend Shared Sub SetAllowFiltering(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.clsFormWrappers.frmRGAvgHourlyStaffCosts.SetAllowFiltering(target, value)
+    End Sub
+
+    Friend Shared Function GetRows(ByVal target As Object) As Object
+        Return DirectCast(target, C1FlexGridBase).Rows
+    End Function
 End Class
 End Namespace

@@ -100,8 +100,8 @@ Partial Public Class frmAddSite
 
             ' On failure the dialog stays open and nothing more is shown here, unlike edit mode
             ' below.
-            If SiteDialogs.Instance2.CheckPathNames(Me, cboServer.Text & "_", _zenrazoFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
-                SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+            If StartupHelpers.StartupTasks.ConnectToSite(Me, cboServer.Text & "_", _zenrazoFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
+                StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
                 retSite = New clAccess.Site
                 retSite.Name = site
                 retSite.Server = cboServer.Text
@@ -113,12 +113,12 @@ Partial Public Class frmAddSite
 
         Else
 
-            If Not SiteDialogs.Instance2.CheckPathNames(Me, cboServer.Text & "_", _zenrazoFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
+            If Not StartupHelpers.StartupTasks.ConnectToSite(Me, cboServer.Text & "_", _zenrazoFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Cannot create this site - the path already exists. Try giving it a different name.", MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             End If
 
-            SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+            StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
             retSite.InstallCode = GetInstallCode()
             retCancelled = False
             Me.Close()

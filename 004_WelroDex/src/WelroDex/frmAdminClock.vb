@@ -90,7 +90,7 @@ Public Class frmAdminClock
 
         hd = New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 14, FontStyle.Bold, False)
 
-        hd.Cells.AddText("Name", modPrint.enumTextAlignment.DefaultAlignment, clPrintData.enumBorders.DefaultBorders, clPrintData.enumBorders.DefaultBorders, False, Nothing)
+        hd.Cells.AddText("Name", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
 
         MaxCols = 0
 
@@ -125,7 +125,7 @@ Public Class frmAdminClock
         For ColI = 0 To MaxCols - 1
             ' Heading text alternates by column parity, matching the in/out alternation of the
             ' cells.
-            hd.Cells.AddText(CStr(IIf(ColI Mod 2 = 0, "Mon ", "Mon")), modPrint.enumTextAlignment.DefaultAlignment, clPrintData.enumBorders.DefaultBorders, clPrintData.enumBorders.DefaultBorders, False, Nothing)
+            hd.Cells.AddText(CStr(IIf(ColI Mod 2 = 0, "Mon ", "Mon")), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
         Next
 
         sd.HeadingRows.Add(hd)
@@ -136,7 +136,7 @@ Public Class frmAdminClock
 
             StaffName = App.RosterHelpers.CurrentStaff.FullNameFromCode(CT.Days(DayI).Entries(EmpIndex).StaffCode, True, False, False, True)
 
-            rd.Cells.AddText(StaffName, modPrint.enumTextAlignment.DefaultAlignment, clPrintData.enumBorders.DefaultBorders, clPrintData.enumBorders.DefaultBorders, False, Nothing)
+            rd.Cells.AddText(StaffName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
 
             CellIndex = 0
 
@@ -150,14 +150,14 @@ Public Class frmAdminClock
                 If CTI < CT.Days(DayI).Entries(EmpIndex).ClockTimes.Count Then
 
                     If CT.Days(DayI).Entries(EmpIndex).ClockTimes(CTI).IsClockIn <> IsInCell Then
-                        rd.Cells.AddText("", modPrint.enumTextAlignment.DefaultAlignment, clPrintData.enumBorders.DefaultBorders, clPrintData.enumBorders.DefaultBorders, False, Nothing)
+                        rd.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                         CellIndex += 1
                     End If
 
                     If CT.Days(DayI).Entries(EmpIndex).ClockTimes(CTI).IsAdded Then
-                        rd.Cells.AddText("IN - " & CT.Days(DayI).Entries(EmpIndex).ClockTimes(CTI).Time.ToString(False, False), modPrint.enumTextAlignment.DefaultAlignment, clPrintData.enumBorders.DefaultBorders, clPrintData.enumBorders.DefaultBorders, False, Nothing)
+                        rd.Cells.AddText("IN - " & CT.Days(DayI).Entries(EmpIndex).ClockTimes(CTI).Time.ToString(False, False), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                     Else
-                        rd.Cells.AddText(CT.Days(DayI).Entries(EmpIndex).ClockTimes(CTI).Time.ToString(False, False), modPrint.enumTextAlignment.DefaultAlignment, clPrintData.enumBorders.DefaultBorders, clPrintData.enumBorders.DefaultBorders, False, Nothing)
+                        rd.Cells.AddText(CT.Days(DayI).Entries(EmpIndex).ClockTimes(CTI).Time.ToString(False, False), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                     End If
 
                     CellIndex += 1
@@ -168,11 +168,11 @@ Public Class frmAdminClock
 
         Next
 
-        sd.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Regular, clPrintData.enumBorders.DefaultBorders)
+        sd.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Regular, clPrintData.enumBorders.NotSet)
 
         ' Column 0 is the name. Time columns run from 1 to MaxCols.
         For ColI = 1 To MaxCols
-            sd.ApplyColumnStyle(ColI, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.DefaultBorders)
+            sd.ApplyColumnStyle(ColI, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.NotSet)
         Next
 
         ' Rows are sorted by name.

@@ -142,7 +142,7 @@ Public Class frmAlerts
             ' The Site column is found by its header text, so renaming the "Site" header would
             ' stop it being hidden from users without LoadAllSites.
             If _comodFiles.Access.LoadAllSites OrElse Me.lvwAlerts.Columns(lstBreaks(i)).Text <> "Site" Then
-                heading.Cells.AddText(Me.lvwAlerts.Columns(lstBreaks(i)).Text, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.BorderDefault, clPrintData.enumBorders.BorderDefault, False, Nothing)
+                heading.Cells.AddText(Me.lvwAlerts.Columns(lstBreaks(i)).Text, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
             End If
         Next
 
@@ -155,13 +155,13 @@ Public Class frmAlerts
         For intMaxCol = 0 To Me.lvwAlerts.Items.Count - 1
             r = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
 
-            r.Cells.AddText(Me.lvwAlerts.Items(intMaxCol).SubItems(lstBreaks(0)).Text, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.BorderDefault, clPrintData.enumBorders.BorderDefault, False, Nothing)
+            r.Cells.AddText(Me.lvwAlerts.Items(intMaxCol).SubItems(lstBreaks(0)).Text, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
             ' The row height starts from the cell in the first display position.
             iHeight = TextHeight(Me.lvwAlerts.Items(intMaxCol).SubItems(lstBreaks(0)).Text, r.Cells(r.Cells.Count - 1).Body.Font, iCurrWidth)
 
             For y = 1 To Me.lvwAlerts.Columns.Count - 1
                 If _comodFiles.Access.LoadAllSites OrElse Me.lvwAlerts.Columns(lstBreaks(y)).Text <> "Site" Then
-                    r.Cells.AddText(Me.lvwAlerts.Items(intMaxCol).SubItems(lstBreaks(y)).Text, modPrint.enumTextAlignment.DefaultAlign, clPrintData.enumBorders.BorderDefault, clPrintData.enumBorders.BorderDefault, False, Nothing)
+                    r.Cells.AddText(Me.lvwAlerts.Items(intMaxCol).SubItems(lstBreaks(y)).Text, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                     ' Only a taller cell raises the height, and it adds 10 of padding. For
                     ' example, cells of 20 and then 35 give 45, and a later cell of 40 leaves it
                     ' at 45.

@@ -4,7 +4,7 @@ Option Strict On
 Namespace WelroDex
 Partial Public Class frmAvailability
     Inherits Form
-    Implements ILeaveView
+    Implements Availability.Dialogs.AvailabilityForm.ILeaveView
 
     ''' <summary>
     ''' Pairs a list item's index with the index of the availability entry it shows; neither value

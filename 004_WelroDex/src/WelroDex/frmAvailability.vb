@@ -54,5 +54,8 @@ Partial Public Class frmAvailability
         End Try
     End Sub
 
+    Friend Shared Function LookupResource(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

@@ -12,6 +12,13 @@ Public Class frmBulkImportPayGroupSelect
     Public CheckForBlankPayGroups As Boolean = False
     Private PayGroupComboBoxes As New SortedList(Of String, ComboBox)
 
+    ''' <summary>
+    ''' For the new-look form built on this one, which sets the fields itself.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Public Sub New(ByVal CheckForBlankPayGroups As Boolean, ByRef StaffNonAPI As SortedList(Of String, SortedList(Of String, frmBulkImport_API.FullStaffDetails)), ByVal AwardDetails As SortedList(Of String, clGroups), ByVal SiteBatches As SortedList(Of String, String), ByVal GroupsWithFixedHoursByEmployee As List(Of String))
 
         ' This call is required by the designer.

@@ -188,7 +188,7 @@ Partial Public Class frmBulkImport_API
         For lngGroupCount = 0 To mAwardDetails.Values.Count - 1
             ' This picks the group in effect at the current time. BuildAllowances uses Today,
             ' which is midnight.
-            lngGroup = mAwardDetails.Values(lngGroupCount).Groups(Now())
+            lngGroup = mAwardDetails.Values(lngGroupCount).GetPayGroupAt(Now())
             lngGroups = lngGroup.Groups.Count - 1
             For lngColGroup = 0 To lngGroups
                 lngCols = lngGroup.Columns._Count - 1
@@ -224,7 +224,7 @@ Partial Public Class frmBulkImport_API
         Dim inColumnsCount As Integer
         mAllowances = New List(Of String)
         For lngGroup = 0 To mAwardDetails.Values.Count - 1
-            ldGroup = mAwardDetails.Values(lngGroup).Groups(Today)
+            ldGroup = mAwardDetails.Values(lngGroup).GetPayGroupAt(Today)
             For lngColGroup = 0 To ldGroup.Groups._Count - 1
                 inColumnsCount = ldGroup.Columns._Count - 1
                 For inGroupIndex = 0 To inColumnsCount

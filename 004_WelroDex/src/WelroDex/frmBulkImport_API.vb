@@ -44,5 +44,52 @@ Partial Public Class frmBulkImport_API
         End Try
     End Sub
 
+    Friend Shared Function LookupByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffList As Object, ByVal staffName As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.FindStaffIndex(staffList, staffName, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetCurrentTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
+
+    Friend Shared Sub ProcessPendingEvents()
+        Global.Availability.Dialogs.AvailabilityForm.ProcessPendingEvents()
+    End Sub
+
+    Friend Shared Function GetEmployeesProgressBar(ByVal target As Object) As Object
+        Return DirectCast(target, frmBulkImport_API).pbEmployees
+    End Function
+
+    Friend Shared Function GetSiteCountLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmBulkImport_API).lblSiteCount
+    End Function
+
+    Friend Shared Function GetSitesLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmBulkImport_API).lblSites
+    End Function
+
+    Friend Shared Function GetStaffCode(ByVal target As Object) As Object
+        Return DirectCast(target, StaffListItem).OldStaffCode
+    End Function
+
+    Friend Shared Function GetStaffCountLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmBulkImport_API).lblStaffCount
+    End Function
+
+    Friend Shared Function GetStaffLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmBulkImport_API).lblStaff
+    End Function
+
+    Friend Shared Function GetStoresProgressBar(ByVal target As Object) As Object
+        Return DirectCast(target, frmBulkImport_API).pbStores
+    End Function
 End Class
 End Namespace

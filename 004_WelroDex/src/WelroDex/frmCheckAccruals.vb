@@ -4,6 +4,13 @@ Public Class frmCheckAccruals
     Private rst As clRoster
     Private lstDepts As List(Of String)
 
+    ''' <summary>
+    ''' For the new-look form built on this one, which sets the fields itself.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Public Sub New(ByVal rstUse As clRoster, ByVal ForDepts As List(Of String))
 
         ' This call is required by the Windows Form Designer.
@@ -112,7 +119,7 @@ Public Class frmCheckAccruals
         Dim iCol As Integer
         ' One heading cell per list column, matching the three cells added to each row.
         For iCol = 0 To lvwAccruals.Columns.Count - 1
-            head.Cells.AddText(lvwAccruals.Columns(iCol).Text, modPrint.enumTextAlignment.Unset, clPrintData.enumBorders.Unset, clPrintData.enumBorders.Unset, False, Nothing)
+            head.Cells.AddText(lvwAccruals.Columns(iCol).Text, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
         Next
         sect.HeadingRows.Add(head)
 
@@ -121,13 +128,13 @@ Public Class frmCheckAccruals
         ' Each row needs at least three subitems, or SubItems(2) throws.
         For Each item As ListViewItem In lvwAccruals.Items
             row = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, System.Drawing.FontStyle.Regular)
-            row.Cells.AddText(item.SubItems(0).Text, modPrint.enumTextAlignment.Unset, clPrintData.enumBorders.Unset, clPrintData.enumBorders.Unset, False, Nothing)
-            row.Cells.AddText(item.SubItems(1).Text, modPrint.enumTextAlignment.Unset, clPrintData.enumBorders.Unset, clPrintData.enumBorders.Unset, False, Nothing)
-            row.Cells.AddText(item.SubItems(2).Text, modPrint.enumTextAlignment.Unset, clPrintData.enumBorders.Unset, clPrintData.enumBorders.Unset, False, Nothing)
+            row.Cells.AddText(item.SubItems(0).Text, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+            row.Cells.AddText(item.SubItems(1).Text, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+            row.Cells.AddText(item.SubItems(2).Text, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
             sect.Rows.Add(row)
         Next
 
-        sect.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 12, System.Drawing.FontStyle.Bold, clPrintData.enumBorders.Unset)
+        sect.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 12, System.Drawing.FontStyle.Bold, clPrintData.enumBorders.NotSet)
         pd.Sections.Add(sect)
 
         ' The print form used depends on whether a capture is in progress.

@@ -17,8 +17,8 @@ Public Class frmCleanup
         grdSites.Rows.Count = 1
         grdProcessing.Rows.Count = 1
 
-        Dim akey As String = _comodFiles.Loc.APIKey
-        Dim bsecret As String = _comodFiles.Loc.APISecret
+        Dim akey As String = _comodFiles.AppCredentials.APIKey
+        Dim bsecret As String = _comodFiles.AppCredentials.APISecret
 
         Dim i As Integer
         Dim j As Integer
@@ -36,7 +36,7 @@ Public Class frmCleanup
         Dim usearr As New List(Of String)
 
         ' The login's own username is listed so its own site survives the filter below.
-        NewSites.Add(_comodFiles.Loc.Username)
+        NewSites.Add(_comodFiles.AppCredentials.Username)
 
         For i = 0 To _comodFiles.GarviDex.Sites.Count - 1
             If NewSites.Contains(_comodFiles.GarviDex.Sites(i).SiteName) = True Then
@@ -68,8 +68,8 @@ Public Class frmCleanup
             ' to the login's credentials and are replaced by the Access entry's when the site is
             ' an Access username; APIKey and APISecret always hold the login's.
             If NewSites.Contains(strAuth) = True OrElse AccessUsers.Contains(strAuth) = True Then
-                akey = _comodFiles.Loc.APIKey
-                bsecret = _comodFiles.Loc.APISecret
+                akey = _comodFiles.AppCredentials.APIKey
+                bsecret = _comodFiles.AppCredentials.APISecret
                 If AccessUsers.Contains(strAuth) = True Then
                     x = AccessUsers.IndexOf(strAuth)
 
@@ -79,8 +79,8 @@ Public Class frmCleanup
                 End If
                 DT.Rows(j).Item("KEY") = akey
                 DT.Rows(j).Item("SECRET") = bsecret
-                DT.Rows(j).Item("APIKey") = _comodFiles.Loc.APIKey
-                DT.Rows(j).Item("APISecret") = _comodFiles.Loc.APISecret
+                DT.Rows(j).Item("APIKey") = _comodFiles.AppCredentials.APIKey
+                DT.Rows(j).Item("APISecret") = _comodFiles.AppCredentials.APISecret
             Else
                 DT.Rows.RemoveAt(j)
             End If

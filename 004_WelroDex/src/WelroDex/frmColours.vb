@@ -339,5 +339,16 @@ Partial Public Class frmColours
     End Sub
 #End Region
 
+    Friend Shared Function GetObjectByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub ApplyPastelColours()
+        Global.App.RosterHelpers.ApplyPastelColours()
+    End Sub
+
+    Friend Shared Function GetColourListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of detColour)).Count
+    End Function
 End Class
 End Namespace

@@ -20,7 +20,7 @@ Public Class frmColoursOT
         Dim lGroup As clPayGroup = _comodFiles.Groups.GetPayGroupAt(Now())
 
         For l1 = 0 To lGroup.Groups.Count - 1
-            Dim lGrp As clPayGroup = lGroup.Groups(l1)
+            Dim lGrp As clGroups.clGroup = lGroup.Groups(l1)
             Dim lOTTitles As List(Of String) = lGrp.GetAllOTColNames()
             For l2 = 0 To lOTTitles.Count - 1
                 ' Titles shared by several pay groups get one row, in first-seen order.

@@ -3,12 +3,15 @@ Imports ObsaTo.Core
 Namespace WelroDex
 Partial Public Class frmCombinedLeaveUnavailability
     Inherits System.Windows.Forms.Form
-    Implements ILeaveView
+    Implements Availability.Dialogs.AvailabilityForm.ILeaveView
 
     Dim mIsSportalAdmin As Boolean
 
+    ' Repeats LeaveRequestCount and UnavailabilityRequestCount of frmCombinedLeaveUnavailability.2.vb (lines 23 and 33), the copies that are built.
+#If False Then
     Public Property LeaveRequestCount As Integer
     Public Property UnavailabilityRequestCount As Integer
+#End If
 
     Public Sub ReadLeaveAndAvailability(ByVal LockFiles As Boolean)
         Dim LD As String

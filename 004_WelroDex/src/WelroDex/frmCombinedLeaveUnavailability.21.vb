@@ -130,11 +130,11 @@ Partial Public Class frmCombinedLeaveUnavailability
         Change = aList.Count > 0 Or uaList.Count > 0 Or Change
 
         If aList.Count > 0 Then
-            modSportal.Send_AvailabilityToSportal(modSportal.SiteCodeForSportal(), aList, CStr(LookupString(23478)), WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer, RosterDates2.DateTimeProvider.CurrentStaff, False)
+            modSportal.Send_AvailabilityToSportal(modSportal.SiteCodeForSportal(), aList, CStr(LookupString(23478)), WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer, App.RosterHelpers.CurrentStaff, False)
         End If
 
         If uaList.Count > 0 Then
-            modSportal.Send_AvailabilityToSportal(modSportal.SiteCodeForSportal(), uaList, StringResources2.StringTable.GetMessageText(23586), WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer, RosterDates2.DateTimeProvider.CurrentStaff, False)
+            modSportal.Send_AvailabilityToSportal(modSportal.SiteCodeForSportal(), uaList, StringResources2.StringTable.GetMessageText(23586), WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer, App.RosterHelpers.CurrentStaff, False)
         End If
 
         If Change Then
@@ -192,14 +192,14 @@ Partial Public Class frmCombinedLeaveUnavailability
         If SelectedIds.Count <> 0 Then
             ' The count shown includes flagged rows that SetToPending will skip. DefaultButton2
             ' makes No the default answer.
-            If Dialogs2.Dialogs2.ShowMessage(Me, CStr(LookupString(688468)) & SelectedIds.Count.ToString & CStr(LookupString(686674)), Microsoft.VisualBasic.MsgBoxStyle.YesNo + Microsoft.VisualBasic.MsgBoxStyle.DefaultButton2, Nothing) = System.Windows.Forms.DialogResult.Yes Then
+            If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(LookupString(688468)) & SelectedIds.Count.ToString & CStr(LookupString(686674)), Microsoft.VisualBasic.MsgBoxStyle.YesNo + Microsoft.VisualBasic.MsgBoxStyle.DefaultButton2, Nothing) = System.Windows.Forms.DialogResult.Yes Then
 
                 SetToPending()
 
             End If
 
         Else
-            Dialogs2.Dialogs2.ShowMessage(Me, CStr(LookupString(688360)), Microsoft.VisualBasic.MsgBoxStyle.OkOnly, Nothing)
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(LookupString(688360)), Microsoft.VisualBasic.MsgBoxStyle.OkOnly, Nothing)
 
         End If
 
@@ -209,7 +209,7 @@ Partial Public Class frmCombinedLeaveUnavailability
     End Sub
     Private Sub OnPrintGridClick(sender As Object, e As EventArgs)
         Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = grdStaffOnLeave
-        PrintGrid(New clGridPrint(grid, RosterDates2.DateTimeProvider.DefaultSiteName & CStr(LookupString(688522)), CStr(LookupString(688522)), False, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0))
+        PrintGrid(New clGridPrint(grid, App.RosterHelpers.DefaultSiteName & CStr(LookupString(688522)), CStr(LookupString(688522)), False, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0))
     End Sub
     Private Sub OnFormLoaded(sender As Object, e As EventArgs)
         LoadStaffLeaves(True)

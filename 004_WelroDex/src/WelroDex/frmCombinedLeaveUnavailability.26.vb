@@ -1,7 +1,7 @@
 Namespace WelroDex
 Partial Public Class frmCombinedLeaveUnavailability
     Inherits Form
-    Implements ILeaveView
+    Implements Availability.Dialogs.AvailabilityForm.ILeaveView
 
 
     Public Sub AmendRosterForLeave(StaffCode As String, LeaveDate As Date, LeaveItem As clRoster.clSplit, RosterDates As List(Of String), Action As String, DatesChanged As List(Of String))

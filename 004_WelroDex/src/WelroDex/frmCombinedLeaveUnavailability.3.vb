@@ -3,7 +3,7 @@ Imports C1.Win.C1FlexGrid
 Namespace WelroDex
 Partial Public Class frmCombinedLeaveUnavailability
     Inherits System.Windows.Forms.Form
-    Implements ILeaveView
+    Implements Availability.Dialogs.AvailabilityForm.ILeaveView
 
 #Region "Availability Functions"
 

@@ -54,7 +54,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' Maps each applicable group to the names of its bookable roles. Roles without AllowBook
         ' are skipped. Example: role A with groups G1 and G2 gives G1 -> [A] and G2 -> [A], with
         ' no duplicate names.
-        payGroup = _comodFiles.Groups.GroupPerDate(SelectedDate)
+        payGroup = _comodFiles.Groups.GetPayGroupAt(SelectedDate)
         _roleNames.Clear()
         For roleIndex = 0 To payGroup.Roles.Count - 1
             If payGroup.Roles(roleIndex).AllowBook Then

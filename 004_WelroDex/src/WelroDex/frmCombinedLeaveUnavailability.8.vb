@@ -3,7 +3,7 @@ Imports C1.Win.C1FlexGrid, ObsaTo, System.ComponentModel
 Namespace WelroDex
 Partial Public Class frmCombinedLeaveUnavailability
     Inherits Form
-    Implements ILeaveView
+    Implements Availability.Dialogs.AvailabilityForm.ILeaveView
 
 
     Public Sub LoadStaffLeaves(IncludeFilters As Boolean)

@@ -119,5 +119,144 @@ Partial Public Class frmCombinedLeaveUnavailability
 
 #End Region
 
+    Friend Shared Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function AddAvailabilityEntry(ByVal availability As Object, ByVal entry As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.AddAvailabilityEntry(availability, entry)
+    End Function
+
+    Friend Shared Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function GetColumnByName(ByVal columns As Object, ByVal name As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetColumnByName(columns, name)
+    End Function
+
+    Friend Shared Function GetGridColumns(ByVal grid As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetGridColumns(grid)
+    End Function
+
+    Friend Shared Function GetObjectListCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetObjectListCount(target)
+    End Function
+
+    Friend Shared Function GetStringListCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetStringListCount(target)
+    End Function
+
+    Friend Shared Function IntToString(ByVal value As Integer) As Object
+        Return Global.WelroDex.Xero.modXero.IntToString(value)
+    End Function
+
+    Friend Shared Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Shared Sub ProcessPendingEvents()
+        Global.Availability.Dialogs.AvailabilityForm.ProcessPendingEvents()
+    End Sub
+
+    Friend Shared Sub SetLabelText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetLabelText(target, value)
+    End Sub
+
+    Friend Shared Function GetAvailabilityItemCount(ByVal target As Object) As Integer
+        Return DirectCast(target, APIIDList(Of AvailabilityItem)).Count
+    End Function
+
+    Friend Shared Function GetAvailabilityListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, APICustomMongoList(Of AvailabilityListItem)).Count
+    End Function
+
+    Friend Shared Function GetCalMain(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability)._calMain
+    End Function
+
+    Friend Shared Function GetChkExcludeLeaveBooking(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).chkExcludeLeaveBooking
+    End Function
+
+    Friend Shared Function GetChkExcludeUnavailability(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).chkExcludeUnAvailability
+    End Function
+
+    Friend Shared Function GetCmbDeptFilter(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).cmbDeptFilter
+    End Function
+
+    Friend Shared Function GetFontSize(ByVal target As Object) As Single
+        Return DirectCast(target, Font).Size
+    End Function
+
+    Friend Shared Function GetGridRedraw(ByVal target As Object) As Boolean
+        Return DirectCast(target, C1FlexGridBase).Redraw
+    End Function
+
+    Friend Shared Function GetLabelText(ByVal target As Object) As Object
+        Return DirectCast(target, Label).Text
+    End Function
+
+    Friend Shared Function GetLblLeaveCount(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).lblLeaveCount
+    End Function
+
+    Friend Shared Function GetLblUnavailabilityCount(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).lblUnavailabilityCount
+    End Function
+
+    Friend Shared Function GetLeaveRequestCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of LeaveRequestAttInfo)).Count
+    End Function
+
+    Friend Shared Function GetLeaveShiftStruct(ByVal target As Object) As Object
+        Return DirectCast(target, clsLeaveDates.clsLeaveDate).getLeaveShiftStruct
+    End Function
+
+    Friend Shared Function GetPnlDepts(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).pnlDepts
+    End Function
+
+    Friend Shared Function GetPnlRequests(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).pnlRequests
+    End Function
+
+    Friend Shared Function GetTpStaffBooked(ByVal target As Object) As Object
+        Return DirectCast(target, frmCombinedLeaveUnavailability).tpStaffBooked
+    End Function
+
+    Friend Shared Function IsAccessSystemEngineer(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Sub SetGridRedraw(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, C1FlexGridBase).Redraw = value
+    End Sub
+
+    Friend Shared Sub SetWordWrap(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, CellStyle).WordWrap = value
+    End Sub
+
+    Friend Shared Function GetColumnWidth(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmAccrualImportLayout.GetColumnWidth(target)
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Shared Function IsChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
+
+    Friend Shared Sub SetColumnWidth(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, Column).Width = value
+    End Sub
 End Class
 End Namespace

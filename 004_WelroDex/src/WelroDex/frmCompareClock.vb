@@ -15,7 +15,7 @@ Public Class frmCompareClock
     Private mbGotCPDates As Boolean
 
     Private Sub frmCompareClock_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+        StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
     End Sub
 
     Private Sub frmCompareClock_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -57,5 +57,37 @@ Partial Public Class frmDepartments_API
             MyBase.Dispose(disposing)
         End Try
     End Sub
+
+    Friend Shared Function ResolveResourceObject(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function IndexOfStaff(ByVal a As Object, ByVal b As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.IndexOfStaff(a, b, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetAddImageButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmDepartments_API).btnAddImage
+    End Function
+
+    Friend Shared Function GetDepartmentDeleteButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmDepartments_API).btnDepartmentDelete
+    End Function
+
+    Friend Shared Function GetDepartmentEditButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmDepartments_API).btnDepartmentEdit
+    End Function
+
+    Friend Shared Function GetMainGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmDepartments_API).fgMain
+    End Function
+
+    Friend Shared Function GetMoveDeptUpButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmDepartments_API).btnMoveDeptUp
+    End Function
+
+    Friend Shared Function GetRosterByDeptCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmDepartments_API).chkRosterByDept
+    End Function
 End Class
 End Namespace

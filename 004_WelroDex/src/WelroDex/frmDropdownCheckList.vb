@@ -155,7 +155,7 @@ Public Class frmDropdownCheckList
 
             If cbSites.SelectedItem = _comodFiles.Access.MainSiteName Then
                 ' Concatenating with "" turns a Nothing server into an empty string.
-                SiteDialogs.Instance2.OpenSiteConnection(Nothing, server & "", _comodFiles.Paths(server & "", userName), userName, installCode, False)
+                StartupHelpers.StartupTasks.ConnectToSite(Nothing, server & "", _comodFiles.Paths(server & "", userName), userName, installCode, False)
                 App.RosterHelpers.CurrentUsername = Cloud.Session.modSession.OrigUsername
                 App.RosterHelpers.DefaultSiteName = _comodFiles.Access.MainSiteName
                 ' Avail is replaced so availability from the previously selected site is not
@@ -177,7 +177,7 @@ Public Class frmDropdownCheckList
                 Else
                     chosenSite = _comodFiles.Access.Sites(cbSites.SelectedIndex)
                 End If
-                SiteDialogs.Instance2.OpenSiteConnection(Nothing, chosenSite.Server & "", _comodFiles.Paths(chosenSite.Server & "", chosenSite.Username), chosenSite.Username, chosenSite.InstallCode, True)
+                StartupHelpers.StartupTasks.ConnectToSite(Nothing, chosenSite.Server & "", _comodFiles.Paths(chosenSite.Server & "", chosenSite.Username), chosenSite.Username, chosenSite.InstallCode, True)
                 App.RosterHelpers.CurrentUsername = chosenSite.Username
                 App.RosterHelpers.DefaultSiteName = chosenSite.Name
                 _comodFiles.Avail = New clAvailability
@@ -191,7 +191,7 @@ Public Class frmDropdownCheckList
                 End If
             End If
         Else
-            SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+            StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
             App.RosterHelpers.CurrentUsername = Cloud.Session.modSession.OrigUsername
             App.RosterHelpers.DefaultSiteName = _comodFiles.Access.MainSiteName
             _comodFiles.Avail = New clAvailability

@@ -201,7 +201,7 @@ Partial Public Class frmEmailRoster
         ' The published copy is read before WriteRoster and cloned. PublishRosterChanges can then
         ' compare the previous published state against the new roster.
         modAPIRosterv2_0.ReadPublishedCopy(Nothing, modSession.Username, StartDate, EndDate, PublishedCopy, True, False)
-        PublishedRoster = _comodMain.WagelochAPIClone(Of ObsaTo.Core.Roster)(PublishedCopy)
+        PublishedRoster = _comodMain.BridatoAPIClone(Of ObsaTo.Core.Roster)(PublishedCopy)
 
         ' Every department found in the roster is added to PublishedDepts, not only the ones
         ' selected.

@@ -8,7 +8,10 @@ Namespace WelroDex
 Partial Public Class frmEmailRoster
     Inherits System.Windows.Forms.Form
 
+    ' Repeats mHours of frmEmailRoster.2.vb (line 8), the copy that is built.
+#If False Then
     Public Property mHours() As clHoursRoster
+#End If
 
     ''' <summary>
     ''' Builds one message for the staff row at StaffIndex and appends it to msList. When the
@@ -125,7 +128,7 @@ Partial Public Class frmEmailRoster
         ' Only SEND messages get the calendar file. It is written to the temp folder under a name
         ' built from the first name and surname. If writing or attaching fails, the message is
         ' still queued, without the calendar.
-        If Me.RosterType = enumRosterType.SEND Then
+        If Me.RosterType = enumRosterType.NORMAL_ROSTER Then
 
             Try
                 Dim SaveString As String = GetTempFolderPath()

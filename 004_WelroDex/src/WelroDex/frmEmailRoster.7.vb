@@ -3,7 +3,7 @@ Imports App
 Imports AppSettings
 Imports RosterRules2
 Imports Helpers2
-Imports Roster.Comparison
+Imports RosterComparisons
 
 Namespace WelroDex
 Partial Public Class frmEmailRoster

@@ -75,5 +75,32 @@ Partial Public Class frmEmailRoster
     Friend Shared _defaultInstance As frmEmailRoster
 #End Region
 
+    Friend Shared Function GetResourceObject(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetSplitBreakDifferential(ByVal a As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.GetSplitBreakDifferential(a)
+    End Function
+
+    Friend Shared Function GetBccCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmEmailRoster).chkBCC
+    End Function
+
+    Friend Shared Function GetCcTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmEmailRoster).txtCC
+    End Function
+
+    Friend Shared Function GetMainGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmEmailRoster).grdMain
+    End Function
+
+    Friend Shared Function GetMessageCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmEmailRoster).chkMessage
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
 End Class
 End Namespace

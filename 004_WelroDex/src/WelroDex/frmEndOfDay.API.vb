@@ -278,5 +278,236 @@ HookEvents:
 
     End Sub
 
+    Friend Shared Function GetObjectByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function AddComboItem(ByVal target As Object, ByVal item As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.AddComboItem(target, item)
+    End Function
+
+    Friend Shared Sub ClearComboItems(ByVal target As Object)
+        Global.WelroDex.frmSMSSend.ClearComboItems(target)
+    End Sub
+
+    Friend Shared Sub CloseForm(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConcatStrings(first, second, third)
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffList As Object, ByVal staffName As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.FindStaffIndex(staffList, staffName, IncludeTerminated)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetComboItems(ByVal target As Object) As Object
+        Return Global.WelroDex.frmLorvoNoConfig.GetComboItems(target)
+    End Function
+
+    Friend Shared Function GetControlHeight(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlHeight(control)
+    End Function
+
+    Friend Shared Function GetControlWidth(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlWidth(control)
+    End Function
+
+    Friend Shared Function GetSplitBreakDifferential(ByVal a As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.GetSplitBreakDifferential(a)
+    End Function
+
+    Friend Shared Function GetStaffEntryCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetStaffEntryCount(a)
+    End Function
+
+    Friend Shared Function GetStringListCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetStringListCount(target)
+    End Function
+
+    Friend Shared Function GetTextBoxText(ByVal target As Object) As Object
+        Return Global.WelroDex.frmSMSSend.GetTextBoxText(target)
+    End Function
+
+    Friend Shared Function GetTimesheetEndDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetEndDate(timesheet)
+    End Function
+
+    Friend Shared Function GetWhiteColor() As Color
+        Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
+    End Function
+
+    Friend Shared Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Shared Sub SetButtonText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
+    End Sub
+
+    Friend Shared Sub SetComboSelectedIndex(ByVal comboBox As Object, ByVal index As Integer)
+        Global.Availability.Dialogs.AvailabilityForm.SetComboSelectedIndex(comboBox, index)
+    End Sub
+
+    Friend Shared Sub SetControlAnchor(ByVal control As Object, ByVal anchor As AnchorStyles)
+        Global.WelroDex.Xero.modXero.SetControlAnchor(control, anchor)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlForeColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetControlForeColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlParent(ByVal control As Object, ByVal parent As Object)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlParent(control, parent)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetLabelText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetLabelText(target, value)
+    End Sub
+
+    Friend Shared Function ShowFormForDate(ByVal form As Object, ByVal periodDate As Date, ByVal flag As Boolean) As Object
+        Return Global.App.RosterHelpers.ShowFormForDate(form, periodDate, flag)
+    End Function
+
+    Friend Shared Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
+    End Function
+
+    Friend Shared Function GetClockCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clClockTimes.clClock)).Count
+    End Function
+
+    Friend Shared Function GetControlHeight2(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlHeight(control)
+    End Function
+
+    Friend Shared Function GetControlWidth2(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlWidth(control)
+    End Function
+
+    Friend Shared Function GetDateCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of Date)).Count
+    End Function
+
+    Friend Shared Function GetHeadingsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).pnlHeadings
+    End Function
+
+    Friend Shared Function GetHideLabelsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).pnlhidelabels
+    End Function
+
+    Friend Shared Function GetHidePanelTimer(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).tmrHidePanel
+    End Function
+
+    Friend Shared Function GetLockDayButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).btnLockDay
+    End Function
+
+    Friend Shared Function GetMainScrollBar(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).vscMain
+    End Function
+
+    Friend Shared Function GetNoDoubleClickPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).pnlNoDoubleClick
+    End Function
+
+    Friend Shared Function GetNotesTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).txtNotes
+    End Function
+
+    Friend Shared Function GetOkButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).btnOK
+    End Function
+
+    Friend Shared Function GetPreviousDayButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).btnPreviousDay
+    End Function
+
+    Friend Shared Function GetReloadSalesButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).btnReloadSales
+    End Function
+
+    Friend Shared Function GetResetButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).btnReset
+    End Function
+
+    Friend Shared Function GetRosterItemCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of RosterListItem)).Count
+    End Function
+
+    Friend Shared Function GetSaveAsIncompleteButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).btnSaveAsIncomplete
+    End Function
+
+    Friend Shared Function GetSearchTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).txtSearch
+    End Function
+
+    Friend Shared Function GetShowAllStaffRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).radShowAllStaff
+    End Function
+
+    Friend Shared Function GetShowDeptComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).cmbShowDept
+    End Function
+
+    Friend Shared Function GetSortCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).cboSort
+    End Function
+
+    Friend Shared Function GetTimesheetItemCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of TimesheetListItem)).Count
+    End Function
+
+    Friend Shared Function GetTimesheetItemStartDate(ByVal target As Object) As Date
+        Return DirectCast(target, TimesheetListItem).StartDate
+    End Function
+
+    Friend Shared Function GetTimesPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).pnlTimes
+    End Function
+
+    Friend Shared Function IsTimesheetSubmitted(ByVal target As Object) As Boolean
+        Return DirectCast(target, TimesheetListItem).Submitted
+    End Function
+
+    Friend Shared Sub SetRadioChecked(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, RadioButton).Checked = value
+    End Sub
+
+    Friend Shared Sub SetReadOnly2(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, TextBoxBase).ReadOnly = value
+    End Sub
+
+    Friend Shared Sub SetScrollValue(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ScrollBar).Value = value
+    End Sub
+
+    Friend Shared Sub SetTimerEnabled(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Timer).Enabled = value
+    End Sub
+
+    Friend Shared Function GetRosterStartDate2(ByVal target As Object) As Date
+        Return DirectCast(target, RosterListItem).StartDate
+    End Function
 End Class
 End Namespace

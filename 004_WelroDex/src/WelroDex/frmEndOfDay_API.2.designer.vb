@@ -6,7 +6,10 @@ Partial Class frmEndOfDay_API
     Public WithEvents lblAccruals As System.Windows.Forms.Label
     Public WithEvents pnlStaffAccruals As System.Windows.Forms.Panel
     Public WithEvents grpStaffAccruals As System.Windows.Forms.GroupBox
+    ' Repeats pnlTimes of frmEndOfDay_API.designer.vb (line 602) under its backing-field name; the designer copy is built.
+#If False Then
     Public WithEvents _pnlTimes As System.Windows.Forms.Panel
+#End If
     Public WithEvents vscMain As System.Windows.Forms.VScrollBar
     Public WithEvents tipMain As System.Windows.Forms.ToolTip
     Public WithEvents tmrHidePanel As System.Windows.Forms.Timer

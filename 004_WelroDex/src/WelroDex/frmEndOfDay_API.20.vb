@@ -285,7 +285,7 @@ Partial Public Class frmEndOfDay_API
     LocOpts.Time.TimeSortingOption = TimeSortOrder
     SaveFormLocation(Me)
 
-    If Not DesignerHelpers.ExternalProvider.CaptureInProgress Then
+    If Not AppSettings.ControlHelpers.CaptureInProgress Then
       ' The handler is detached so that resetting the index does not run this method again.
       RemoveHandler cboSort.SelectedIndexChanged, AddressOf OnSortOptionChanged
       cboSort.SelectedIndex = 0

@@ -27,7 +27,7 @@ Partial Public Class frmEndOfDay_API
 
         ' The two paths measure different controls, and only the second subtracts 2 rows from the
         ' computed count.
-        If DesignerHelpers.ExternalProvider.CaptureInProgress = True Then
+        If AppSettings.ControlHelpers.CaptureInProgress = True Then
             iShiftsPerDay = CalculateSalesPeriod(GetControlHeight2(GetShiftControlParent()), False)
         Else
             iShiftsPerDay = CalculateSalesPeriod(GetControlHeight(Me), True) - 2
@@ -215,7 +215,7 @@ Partial Public Class frmEndOfDay_API
     Private Sub RefreshTimesheetData()
 
         ' The snapshot is only saved while a capture is in progress.
-        If DesignerHelpers.ExternalProvider.CaptureInProgress = False Then
+        If AppSettings.ControlHelpers.CaptureInProgress = False Then
 
             Exit Sub
         End If
@@ -280,7 +280,7 @@ Partial Public Class frmEndOfDay_API
     Private Sub NotifyParentForm()
 
         ' Nothing happens unless a capture is in progress and SetParentForm has set a parent.
-        If DesignerHelpers.ExternalProvider.CaptureInProgress = True Then
+        If AppSettings.ControlHelpers.CaptureInProgress = True Then
             If _parentForm IsNot Nothing Then
                 Call ApplyUndoRedoState(_parentForm)
             End If

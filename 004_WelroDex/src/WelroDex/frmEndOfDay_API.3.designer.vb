@@ -16,7 +16,10 @@ Partial Class frmEndOfDay_API
     Public WithEvents pnlhidelabels As System.Windows.Forms.Panel
     Public WithEvents cmbShowDept As System.Windows.Forms.ComboBox
     Public WithEvents Label2 As System.Windows.Forms.Label
+    ' Repeats PictureBox1 of frmEndOfDay_API.designer.vb (line 603) under its backing-field name; the designer copy is built.
+#If False Then
     Public WithEvents _PictureBox1 As System.Windows.Forms.PictureBox
+#End If
     Public WithEvents txtSearch As System.Windows.Forms.TextBox
     Public WithEvents btnNextDay As System.Windows.Forms.Button
     Public WithEvents btnPreviousDay As System.Windows.Forms.Button

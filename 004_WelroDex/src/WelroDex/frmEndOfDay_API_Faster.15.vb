@@ -105,7 +105,7 @@ Namespace WelroDex
 			End If
 
 			'Update roster and timesheet displays
-			modAPITimesheetFillv2_0.UpdateDay(mTimesheetAPIv2_0, Username, StaffAPI, msDepartmentFilter, mtTimesheetStartDate, miDayIndexBase14, _roster, _clockTimes, ClockTimesAlternate, True, False, _clockDay, GarviDex, SiteSettings, Groups.GetGroupByDate(mtTimesheetStartDate), Nothing)
+			modAPITimesheetFillv2_0.UpdateDay(mTimesheetAPIv2_0, Username, StaffAPI, msDepartmentFilter, mtTimesheetStartDate, miDayIndexBase14, _roster, _clockTimes, ClockTimesAlternate, True, False, _clockDay, GarviDex, SiteSettings, Groups.GetPayGroupAt(mtTimesheetStartDate), Nothing)
 
 			' This runs after UpdateDay, so shifts that UpdateDay put back for the day are checked
 			' for overlap too.

@@ -186,7 +186,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' Cleared first so every early exit leaves the label empty.
         lblAccruals.Text = ""
 
-        pGroup = CType(_comodFiles.Groups.GroupDefinitionActiveOn(mtTimesheetStartDate), clGroups.clPayGroup)
+        pGroup = CType(_comodFiles.Groups.GetPayGroupAt(mtTimesheetStartDate), clGroups.clPayGroup)
         If _comodFiles.GarviDex.SiteDoesNotUseAccruals Then Exit Sub
         If Not PayGroupUsesAccruals(pGroup) Then Exit Sub
 

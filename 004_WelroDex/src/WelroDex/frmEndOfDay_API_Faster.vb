@@ -57,5 +57,133 @@ Partial Public Class frmEndOfDay_API_Faster
 
 
 #End Region 'DECLARATIONS
+
+    Friend Shared Function LookupById(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub CloseForm(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function FocusControl(ByVal a As Object) As Boolean
+        Return Global.WelroDex.frmNewLookSettingsRoster.FocusControl(a)
+    End Function
+
+    Friend Shared Function GetControlHeight(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlHeight(control)
+    End Function
+
+    Friend Shared Function GetControlWidth(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlWidth(control)
+    End Function
+
+    Friend Shared Function GetCurrentTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetSplitBreakDifferential(ByVal a As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.GetSplitBreakDifferential(a)
+    End Function
+
+    Friend Shared Function GetStaffEntryCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetStaffEntryCount(a)
+    End Function
+
+    Friend Shared Function GetWhiteColor() As Color
+        Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
+    End Function
+
+    Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Function LoadSalesForDay(ByVal sales As Object, ByVal ForWhatInterface As enmSalesType, ByVal currentDate As Date, ByVal daysIndex As Integer) As Object
+        Return Global.WelroDex.uctSales.LoadSalesForDay(sales, ForWhatInterface, currentDate, daysIndex)
+    End Function
+
+    Friend Shared Function GetControlBottom(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Bottom
+    End Function
+
+    Friend Shared Function GetControlHeight2(ByVal control As Object) As Integer
+        Return Global.App.RosterHelpers.GetControlHeight(control)
+    End Function
+
+    Friend Shared Function GetControlRight(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Right
+    End Function
+
+    Friend Shared Function GetHideLabelsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).pnlhidelabels
+    End Function
+
+    Friend Shared Function GetHideNoPayRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).radHideNoPay
+    End Function
+
+    Friend Shared Function GetMainScrollBar(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).vscMain
+    End Function
+
+    Friend Shared Function GetNextDayButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).btnNextDay
+    End Function
+
+    Friend Shared Function GetPreviousDayButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).btnPreviousDay
+    End Function
+
+    Friend Shared Function GetReloadSalesButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).btnReloadSales
+    End Function
+
+    Friend Shared Function GetSalesGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).grdSales
+    End Function
+
+    Friend Shared Function GetSaveAsIncompleteButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).btnSaveAsIncomplete
+    End Function
+
+    Friend Shared Function GetSearchTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).txtSearch
+    End Function
+
+    Friend Shared Function GetShowAllStaffRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).radShowAllStaff
+    End Function
+
+    Friend Shared Function GetShowExceptionsRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster).radOnlyShowExceptions
+    End Function
+
+    Friend Shared Function GetTimesPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API_Faster)._pnlTimes
+    End Function
+
+    Friend Shared Sub SetScrollValue(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ScrollBar).Value = value
+    End Sub
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Shared Function IsStaffTerminated(ByVal entry As Object) As Boolean
+        Return Global.WelroDex.frmSMSSend.IsStaffTerminated(entry)
+    End Function
+
+    Friend Shared Function GetRosterStartDate2(ByVal target As Object) As Date
+        Return DirectCast(target, Core.RosterListItem).StartDate
+    End Function
+
+    Friend Shared Function GetTimesheetStartDate(ByVal target As Object) As Date
+        Return DirectCast(target, Core.TimesheetListItem).StartDate
+    End Function
 End Class
 End Namespace

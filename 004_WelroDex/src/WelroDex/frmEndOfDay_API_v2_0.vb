@@ -201,7 +201,7 @@ Partial Public Class frmEndOfDay_API
         Dim sMessage As String
         Dim bResult As Boolean
 
-        objPayGroup = _comodFiles.Groups.GroupForStartDate(mtTimesheetStartDate)
+        objPayGroup = _comodFiles.Groups.GetPayGroupAt(mtTimesheetStartDate)
 
         If objPayGroup Is Nothing Then
             Return True

@@ -130,13 +130,13 @@ Partial Public Class frmExceptionReport
                 ' The main site always connects with the application credentials, not with its own
                 ' entry in the site list.
                 If strSiteName = _comodFiles.Access.MainSiteName Then
-                    SiteDialogs.Instance2.ConnectToServer(Nothing, strServer & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(strServer & StringTable.StringTable.GetMessageText(210402), strUsername), strUsername, strInstallCode, False)
+                    StartupHelpers.StartupTasks.ConnectToSite(Nothing, strServer & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(strServer & StringTable.StringTable.GetMessageText(210402), strUsername), strUsername, strInstallCode, False)
                     App.RosterHelpers.CurrentUsername = strUsername
                     App.RosterHelpers.DefaultSiteName = _comodFiles.Access.MainSiteName
                     strStaffUser = strUsername
                 ElseIf blnOtherSite Then
                     clSite = _comodFiles.Access.Sites(intSiteIndex)
-                    SiteDialogs.Instance2.ConnectToServer(Nothing, clSite.Server & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(clSite.Server & StringTable.StringTable.GetMessageText(210402), clSite.Username), clSite.Username, clSite.InstallCode, False)
+                    StartupHelpers.StartupTasks.ConnectToSite(Nothing, clSite.Server & StringTable.StringTable.GetMessageText(210402), _comodFiles.Paths(clSite.Server & StringTable.StringTable.GetMessageText(210402), clSite.Username), clSite.Username, clSite.InstallCode, False)
                     App.RosterHelpers.CurrentUsername = clSite.Username
                     App.RosterHelpers.DefaultSiteName = clSite.Name
                     strStaffUser = clSite.Username
@@ -153,7 +153,7 @@ Partial Public Class frmExceptionReport
             End If
         Next
         grdSiteList = Nothing
-        SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+        StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
         _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(clSettings)
         _comodSerialise.ReadDepartments(Nothing, False, False, True)
         App.RosterHelpers.CurrentUsername = strOldUsername

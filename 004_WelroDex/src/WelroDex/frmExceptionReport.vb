@@ -40,5 +40,29 @@ Partial Class frmExceptionReport
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents StaffListComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents SaveToExcelButton As System.Windows.Forms.Button
+
+    Friend Shared Function GetLocalizedText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ResolveHandleFromToken(ByVal token As Integer) As RuntimeTypeHandle
+        Return Global.Generated.ModuleTokenResolver.GetTypeHandleByToken(token)
+    End Function
+
+    Friend Shared Function ContainsText(ByVal text As Object, ByVal search As Object) As Boolean
+        Return Global.WelroDex.clsSiteFiles.ContainsText(text, search)
+    End Function
+
+    Friend Shared Function ConvertStaffForPrinting(ByVal staffList As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertStaffForPrinting(staffList)
+    End Function
+
+    Friend Shared Function FindGroupIndex(ByVal a As Object, ByVal b As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindGroupIndex(a, b)
+    End Function
+
+    Friend Shared Function GetTotalMinutes(ByVal target As Object) As Integer
+        Return DirectCast(target, clSubmitted.clDay).TotalMinutes
+    End Function
 End Class
 End Namespace

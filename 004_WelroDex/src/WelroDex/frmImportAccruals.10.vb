@@ -223,7 +223,7 @@ Partial Public Class frmImportAccruals
                         pnlWizardTwo.Visible = True
                         lblInstruct.Text = CStr(GetResourceString(335394))
                         ' Only these two formats run an import here.
-                        If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY Then
+                        If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO Then
                             ProcessAccrualImport()
                         ElseIf _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN Then
                             ImportMicropayMeridianAccruals()

@@ -40,7 +40,7 @@ Partial Public Class frmImportAccruals
         ' This dialog appears on close unless the settings hold exactly one site named "Default
         ' Site".
         If _garviDexSettings.Sites.Count <> 1 OrElse _garviDexSettings.Sites(0).SiteName <> "Default Site" Then
-            SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+            StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
         End If
     End Sub
 #End Region

@@ -11,7 +11,7 @@ Partial Public Class frmImportAccruals
         Dim sTempMYOBName As String
         Dim sResponseXml As String
         Dim sError As String
-        Dim oQbxml As clDB_Reckon_Hosted.QbxmlSession
+        Dim oQbxml As clDB_Reckon_Hosted.QBXML
         Dim oEmployee As clDB_Reckon_Hosted.EmployeeRet
         Dim uStaff As clStaff.Entry
         Dim i As Integer, iLastEmployee As Integer
@@ -59,7 +59,7 @@ Partial Public Class frmImportAccruals
                 End Try
 
                 If sResponseXml <> "" Then
-                    oQbxml = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QbxmlSession)(sResponseXml)
+                    oQbxml = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QBXML)(sResponseXml)
 
                     ' Only a non-negative status is read. A negative one ends the run with no rows
                     ' added.

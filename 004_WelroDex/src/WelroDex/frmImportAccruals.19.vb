@@ -200,7 +200,7 @@ Partial Public Class frmImportAccruals
 
         ' Every balance is rounded to the places set by the group in effect now. For example,
         ' 12.3456 with 2 places gives 12.35.
-        NoOfDecimals = _comodFiles.Groups.GetGroupAtDate(Now).RoundAccrualsToDP
+        NoOfDecimals = _comodFiles.Groups.GetPayGroupAt(Now).RoundAccrualsToDP
 
         ' The grid is cleared only after both fetches succeed, so a failed fetch keeps the earlier
         ' rows.

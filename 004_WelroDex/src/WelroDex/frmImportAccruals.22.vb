@@ -344,5 +344,177 @@ Partial Class frmImportAccruals
     Friend Shared Function GetBtnFileToImportBrowse(form As Object) As Object
         Return DirectCast(form, frmImportAccruals).btnFileToImportBrowse
     End Function
+
+    Friend Shared Function ResolveTypeHandle(ByVal token As Integer) As RuntimeTypeHandle
+        Return Global.Generated.ModuleTokenResolver.GetTypeHandleByToken(token)
+    End Function
+
+    Friend Shared Function AddComboItem(ByVal target As Object, ByVal item As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.AddComboItem(target, item)
+    End Function
+
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function GetColumnCount(ByVal columns As Object) As Integer
+        Return Global.WelroDex.clsGenericAccrImport.GetColumnCount(columns)
+    End Function
+
+    Friend Shared Function GetColumnName(ByVal column As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.GetColumnName(column)
+    End Function
+
+    Friend Shared Function GetComboItems(ByVal target As Object) As Object
+        Return Global.WelroDex.frmLorvoNoConfig.GetComboItems(target)
+    End Function
+
+    Friend Shared Function GetGroupAtDate(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return Global.WelroDex.clsSiteFiles.GetGroupAtDate(groups, PeriodStartDate)
+    End Function
+
+    Friend Shared Function GetXmlNodeName(ByVal node As Object) As Object
+        Return Global.WelroDex.Xero.modXero.GetXmlNodeName(node)
+    End Function
+
+    Friend Shared Function IntToText(ByVal value As Integer) As Object
+        Return Global.CompilerShims.RosterHelpers.IntToText(value)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function LateGetMember(ByVal target As Object, ByVal targetType As Type, ByVal memberName As Object, ByVal arguments As Object, ByVal argumentNames As Object, ByVal typeArguments As Object, ByVal copyBack As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.LateGetMember(target, targetType, memberName, arguments, argumentNames, typeArguments, copyBack)
+    End Function
+
+    Friend Shared Sub RunStartupTask()
+        Global.Availability.Dialogs.AvailabilityForm.RunStartupTask()
+    End Sub
+
+    Friend Shared Sub SetColumnCaption(ByVal column As Object, ByVal caption As Object)
+        Global.Availability.Dialogs.AvailabilityForm.SetColumnCaption(column, caption)
+    End Sub
+
+    Friend Shared Sub SetColumnCount(ByVal columns As Object, ByVal count As Integer)
+        Global.Availability.Dialogs.AvailabilityForm.SetColumnCount(columns, count)
+    End Sub
+
+    Friend Shared Sub SetColumnName(ByVal column As Object, ByVal name As Object)
+        Global.Availability.Dialogs.AvailabilityForm.SetColumnName(column, name)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetGridCell(ByVal grid As Object, ByVal row As Integer, ByVal col As Object, ByVal value As Object)
+        Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.SetGridCell(grid, row, col, value)
+    End Sub
+
+    Friend Shared Sub SetRowCount(ByVal rows As Object, ByVal count As Integer)
+        Global.Availability.Dialogs.AvailabilityForm.SetRowCount(rows, count)
+    End Sub
+
+    Friend Shared Function SplitString(ByVal a As Object, ByVal b As Object) As Object
+        Return Global.WelroDex.RosterStripAPIv1_0.SplitString(a, b)
+    End Function
+
+    Friend Shared Function GetBasicAccrualCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of XeroJSON.modXero.BasicAccrual)).Count
+    End Function
+
+    Friend Shared Function GetBasicAccrualDataCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of XeroJSON.modXero.BasicAccrualData)).Count
+    End Function
+
+    Friend Shared Function GetDiagsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportAccruals).pnlDiags
+    End Function
+
+    Friend Shared Function GetEmployeeFirstName(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.EmployeeRet).FirstName
+    End Function
+
+    Friend Shared Function GetEmployeeIsActive(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.EmployeeRet).IsActive
+    End Function
+
+    Friend Shared Function GetEmployeeName(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.EmployeeRet).Name
+    End Function
+
+    Friend Shared Function GetFileToImportTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportAccruals).txtFileToImport
+    End Function
+
+    Friend Shared Function GetGridColumns2(ByVal grid As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetGridColumns(grid)
+    End Function
+
+    Friend Shared Function GetHideUntickedCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportAccruals).chkHideUnticked
+    End Function
+
+    Friend Shared Function GetInstructLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportAccruals).lblInstruct
+    End Function
+
+    Friend Shared Function GetMyobUserId(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).UserID
+    End Function
+
+    Friend Shared Function GetOtherDelimitationTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportAccruals).txtOtherDelimitation
+    End Function
+
+    Friend Shared Function GetPremierConnectType(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).PremierConnectType
+    End Function
+
+    Friend Shared Function GetSickHoursAvailable(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.SickHours).HoursAvailable
+    End Function
+
+    Friend Shared Function GetStatsGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportAccruals).grdstats
+    End Function
+
+    Friend Shared Function GetVacationHours(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.EmployeePayrollInfo).VacationHours
+    End Function
+
+    Friend Shared Function GetVacationHoursAvailable(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.VacationHours).HoursAvailable
+    End Function
+
+    Friend Shared Function GetXmlNodeCount(ByVal target As Object) As Integer
+        Return DirectCast(target, Xml.XmlNodeList).Count
+    End Function
+
+    Friend Shared Sub SetControlWaitCursor(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Control).UseWaitCursor = value
+    End Sub
+
+    Friend Shared Sub SetRowVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid.rowInfo).Visible = value
+    End Sub
+
+    Friend Shared Function GetRowAddInfoCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmStaffEdit_API.GetRowAddInfoCount(target)
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetGridRows(ByVal grid As Object) As Object
+        Return Global.WelroDex.clsGenericAccrImport.GetGridRows(grid)
+    End Function
 End Class
 End Namespace

@@ -10,6 +10,8 @@ Namespace WelroDex
 
 #Region " Class Accrual Emp Key TESTING "
 
+        ' Repeats the class EmpAccrual of frmImportAccruals.24.vb (line 13), the copy that is built.
+#If False Then
         ''' <summary>
         ''' Holds one employee's accrual entries, one per entitlement and leave-type pair.
         ''' </summary>
@@ -45,6 +47,7 @@ Namespace WelroDex
             End Function
 
         End Class
+#End If
 
         Private Class EmpAccrualDetailed
             Public EntitlementName As String            'Text Name, for descriptive purposes

@@ -45,7 +45,7 @@ Partial Public Class frmImportAccruals
 
             With _globalSettings
 
-                If _garviDexSettings.PayrollFormat = enmPayrollFormat.MERIDIAN Then
+                If _garviDexSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN Then
 
                     For i As Integer = 0 To _garviDexSettings.Sites.Count - 1
                         ' MERIDIAN takes every site regardless of batch. The index stored is the
@@ -184,7 +184,7 @@ Partial Public Class frmImportAccruals
 
         Select Case _garviDexSettings.PayrollFormat
 
-            Case enmPayrollFormat.MERIDIAN, enmPayrollFormat.TABS
+            Case enmPayrollFormat.MICROPAY_MERIDIAN, enmPayrollFormat.TABS
 
                 For i As Integer = 0 To _comodFiles.GlobalSettings.StoreMapping.Count - 1
                     With _comodFiles.GlobalSettings.StoreMapping(i)

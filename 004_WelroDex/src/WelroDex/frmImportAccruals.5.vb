@@ -112,7 +112,7 @@ Partial Public Class frmImportAccruals
       cboDataFormat.SelectedIndex = 0
       UpdateDataFormatSettings()
     Else
-      Dialogs2.Dialogs2.ShowMessage(Me, GetResourceString(333186), MsgBoxStyle.OkOnly, Nothing)
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, GetResourceString(333186), MsgBoxStyle.OkOnly, Nothing)
       Close()
     End If
 

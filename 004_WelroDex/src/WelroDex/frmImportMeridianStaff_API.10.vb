@@ -31,10 +31,10 @@ Partial Public Class frmImportMeridianStaff_API
         nUpdatedCount = 0
         oDeletes = New List(Of frmImportDelete_API.delInfo)
 
-        lSiteList = _comodFiles.GlobalSettings.GetSiteListFromStoreMappings(_settings.PayrollFormat)
+        lSiteList = _comodFiles.GlobalSettings.GetSiteListFromStoreMappings(_softwareSettings.PayrollFormat)
 
         ' These formats take their sites from the company file keys instead of the store mappings.
-        If _settings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _settings.PayrollFormat = enmPayrollFormat.ASCENDER Then
+        If _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
             lSiteList.Clear()
 
             For i = 0 To SiteCompanyFiles.Keys.Count - 1
@@ -106,13 +106,13 @@ Partial Public Class frmImportMeridianStaff_API
 
                 ' Takes the pay group current at this moment. When the site is not found, the
                 ' previous site's group is kept.
-                _selectedPayGroup = _comodFiles.Groups.GetGroupAt(Now)
+                _selectedPayGroup = _comodFiles.Groups.GetPayGroupAt(Now)
             End If
 
             If lSites.Count > 0 Then
                 ' A False result stops the remaining sites. Counts, deletes and errors gathered so
                 ' far are still reported below.
-                If GetStaffToDelete(lMeridianAPIStaff, lMeridianStaff, lSiteList(MainCount), lSites, nAddedCount, nUpdatedCount, oDeletes, sErrors) = False Then
+                If AddStaffMember_NewTABS(lMeridianAPIStaff, lMeridianStaff, lSiteList(MainCount), lSites, nAddedCount, nUpdatedCount, oDeletes, sErrors) = False Then
                     Exit For
                 End If
             End If
@@ -128,7 +128,7 @@ Partial Public Class frmImportMeridianStaff_API
 
         'Give the user the option to delete staff
         If oDeletes.Count > 0 Then
-            Dim oImportDelete As New frmImportDelete_API(oDeletes, _settings.PayrollFormat)
+            Dim oImportDelete As New frmImportDelete_API(oDeletes, _softwareSettings.PayrollFormat)
             oImportDelete.ShowDialog(Me)
         End If
 
@@ -158,11 +158,11 @@ Partial Public Class frmImportMeridianStaff_API
 
         ' Accrual import is offered only for these two formats, and it reuses the staff file just
         ' chosen.
-        If _settings.PayrollFormat = enmPayrollFormat.TABS OrElse _settings.PayrollFormat = enmPayrollFormat.PAY2G2 Then
+        If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.PAY2G2 Then
             If chkBranchToAccrualImport.Checked Then
-                If DesignerHelpers.ExternalProvider.UseNewLookForms Then
-                    oImportAccruals = New frmNewLookImportAccruals(_canEditStaff, True, _settings, _globalSettings, Me)
-                    oImportAccruals.txtFileToImport.Text = OpenFileDialog1.FileName
+                If AppSettings.ControlHelpers.UseNewLookForms Then
+                    oImportAccruals = New frmNewLookImportAccruals(_canEditStaff, True, _softwareSettings, _globalSettings, Me)
+                    oImportAccruals.txtFileToImport.Text = ofdMain.FileName
 
                     ' The accrual form is shown only if it was not disposed while being
                     ' constructed.
@@ -171,8 +171,8 @@ Partial Public Class frmImportMeridianStaff_API
                         oImportAccruals.ShowDialog(Me)
                     End If
                 Else
-                    oImportAccruals_Old = New frmImportAccruals(_canEditStaff, True, _settings, _globalSettings, Me)
-                    oImportAccruals_Old.txtFileToImport.Text = OpenFileDialog1.FileName
+                    oImportAccruals_Old = New frmImportAccruals(_canEditStaff, True, _softwareSettings, _globalSettings, Me)
+                    oImportAccruals_Old.txtFileToImport.Text = ofdMain.FileName
 
                     If Not oImportAccruals_Old.IsDisposed Then
                         oImportAccruals_Old.Enabled = True
@@ -193,11 +193,11 @@ Partial Public Class frmImportMeridianStaff_API
             'Don't do anything
         End Try
 
-        If _settings.PayrollFormat = enmPayrollFormat.TABS Then
+        If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS Then
             Try
                 ' TABS files go to the Recycle Bin rather than being deleted outright. Any failure
                 ' is ignored.
-                My.Computer.FileSystem.DeleteFile(OpenFileDialog1.FileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                My.Computer.FileSystem.DeleteFile(ofdMain.FileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             Catch ex As Exception
             End Try
         End If
@@ -230,7 +230,7 @@ Partial Public Class frmImportMeridianStaff_API
             ' because they fill more columns.
             Dim sCustom(15) As String
 
-            If _settings.PayrollFormat = enmPayrollFormat.FLAREHR Then
+            If _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR Then
                 ReDim sCustom(16)
                 ' The site comes from the full site name in column 1. A site with a separate
                 ' payroll is redirected to its main site before matching.
@@ -285,7 +285,7 @@ Partial Public Class frmImportMeridianStaff_API
                     lSites.Add(sCustom)
                 End If
 
-            ElseIf _settings.PayrollFormat = enmPayrollFormat.ASCENDER Then
+            ElseIf _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
                 Dim nOurSite As Integer
 
                 ' The fixed part takes indices 0 to 17, and rate then boolean columns follow. With
@@ -381,7 +381,7 @@ Partial Public Class frmImportMeridianStaff_API
                     sCustom(13) = sStaffsIPN
                     ' Phone and reference are filled only for TABS and PAY2G2. Other formats get
                     ' empty strings.
-                    If _settings.PayrollFormat = enmPayrollFormat.TABS OrElse _settings.PayrollFormat = enmPayrollFormat.PAY2G2 Then
+                    If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.PAY2G2 Then
                         sCustom(14) = oRecord.Phone
                         sCustom(15) = oRecord.Reference
                     Else

@@ -45,7 +45,7 @@ Partial Public Class frmImportMeridianStaff_API
             'For Meridian Alsatia we add same person to a different site. We must check both the code and the external code.
             'Otherwise the approve for payroll does not know who to update and you get a double up
             If bSameStaff Then
-                x = IndexOfExternalPayrollCode(NewStaff, Field_Location, ExtPayrollCode, True, PinCode.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO, False)
+                x = IndexOfExternalPayrollCode(NewStaff, Field_Location, ExtPayrollCode, True, _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO, False)
             Else
                 x = IndexOf(NewStaff, Field_CodeStaffToImport, True)
             End If
@@ -54,7 +54,7 @@ Partial Public Class frmImportMeridianStaff_API
 
             Dim OnboardingUUID = strStaff(i)(15)
             If OnboardingUUID <> "" Then
-                OnBoardInfo = MailServices.OnboardingEmailHelper.FindOnboardingInfo(OnboardingUUID, OnboardingStaff, IsPayroll())
+                OnBoardInfo = MailServices.OnboardingEmailHelper.FindOnboardingStaffByEmail(OnboardingUUID, OnboardingStaff, IsPayroll())
             End If
 
             Select Case strStaff(i)(0)
@@ -67,7 +67,7 @@ Partial Public Class frmImportMeridianStaff_API
                         If ((WasTerminatedBefore(NewStaff.Items(x), Now)) = True) Then
                             NewStaff.Items(x).ExternalPayrollCode = ""
                             If bSameStaff Then
-                                x = IndexOfExternalPayrollCode(NewStaff, Field_Location, ExtPayrollCode, False, PinCode.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO, False)
+                                x = IndexOfExternalPayrollCode(NewStaff, Field_Location, ExtPayrollCode, False, _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO, False)
                             Else
                                 x = IndexOf(NewStaff, Field_CodeStaffToImport, False)
                             End If
@@ -85,7 +85,7 @@ Partial Public Class frmImportMeridianStaff_API
                     If x <> -1 Then
                         ' Answering No writes the list as it stands and stops the import for this
                         ' site. Yes skips the row and records the name in StaffToNotImport.
-                        If (MessageBox.Show(Me, "This staff member has already been imported (code " & strStaff(i)(4) & " " & strStaff(i)(3) & " is in BridaTo as " & NewStaff.Items(x).LastName & ", " & NewStaff.Items(x).FirstName & "). This import file indicates that this staff member is a brand new start. Did you mean to apply their terminations only instead and bring in their staff code from BridaTo instead (Note:this option will also retrieve current staff data from BridaTo, not just terminations)", "Warning", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No) Then
+                        If (MessageBox.Show(Me, "This staff member has already been imported (code " & strStaff(i)(4) & " " & strStaff(i)(3) & " is in BridaTo as " & NewStaff.Items(x).Surname & ", " & NewStaff.Items(x).FirstName & "). This import file indicates that this staff member is a brand new start. Did you mean to apply their terminations only instead and bring in their staff code from BridaTo instead (Note:this option will also retrieve current staff data from BridaTo, not just terminations)", "Warning", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No) Then
                             WriteStaffAPI2_0(Me, SiteCode, False, CurrentStaff, NewStaff, False, False)
                             Return False
                         Else
@@ -111,7 +111,7 @@ Partial Public Class frmImportMeridianStaff_API
 
 
                     'Employee losing monday for 0.6 employees sum of split shift date. 
-                    If PinCode.PayrollFormat = enmPayrollFormat.TABS AndAlso strStaff(i)(9).Length = 2 Then
+                    If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS AndAlso strStaff(i)(9).Length = 2 Then
                         Select Case (strStaff(i)(9).Substring(0, 1))
                             Case "X"
                                 NewStaffMem.NotAllowed(DayOfWeek.Monday) = True
@@ -128,12 +128,12 @@ Partial Public Class frmImportMeridianStaff_API
                             Case Else
 
                         End Select
-                    ElseIf PinCode.PayrollFormat <> enmPayrollFormat.FLAREHR Then
+                    ElseIf _softwareSettings.PayrollFormat <> enmPayrollFormat.FLAREHR Then
                         ' FLAREHR uses column 7 as pay level instead of the auto-pay flag. A TABS
                         ' row without two-character day flags also reaches this branch.
                         NewStaffMem.AutoPay = (strStaff(i)(7) = "U")
                     End If
-                    Select Case PinCode.PayrollFormat
+                    Select Case _softwareSettings.PayrollFormat
                         Case enmPayrollFormat.SUN_SYSTEMS
                         Case enmPayrollFormat.TABS
                             NewStaffMem.ExternalPayrollLoc = strStaff(i)(10)
@@ -147,7 +147,7 @@ Partial Public Class frmImportMeridianStaff_API
                         NewStaffMem.DOB.Set = False
                     End Try
 
-                    If PinCode.PayrollFormat = enmPayrollFormat.TABS OrElse PinCode.PayrollFormat = enmPayrollFormat.FLAREHR OrElse PinCode.PayrollFormat = enmPayrollFormat.ASCENDER Then
+                    If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
                         ' A start date that cannot be assigned is ignored and the row still
                         ' imports.
                         Try
@@ -163,7 +163,7 @@ Partial Public Class frmImportMeridianStaff_API
 
 
                     Dim strPayGroup As String
-                    Select Case PinCode.PayrollFormat
+                    Select Case _softwareSettings.PayrollFormat
                         Case Else
                             strPayGroup = GarviDex.Sites(SiteIndex).PayGroupBatch
                     End Select
@@ -186,7 +186,7 @@ Partial Public Class frmImportMeridianStaff_API
 
                     ' A non-blank column 15 sets the email and turns on its central override. A
                     ' blank one turns the override off.
-                    If PinCode.PayrollFormat = enmPayrollFormat.FLAREHR OrElse PinCode.PayrollFormat = enmPayrollFormat.ASCENDER OrElse PinCode.PayrollFormat = enmPayrollFormat.Approve_For_Payroll Then
+                    If _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.Approve_For_Payroll Then
                         If strStaff(i)(15) <> "" Then
                             NewStaffMem.CentralOverrides.Email = True
                             NewStaffMem.Email = strStaff(i)(15).Trim
@@ -194,15 +194,15 @@ Partial Public Class frmImportMeridianStaff_API
                             NewStaffMem.CentralOverrides.Email = False
                         End If
 
-                        If PinCode.PayrollFormat = enmPayrollFormat.FLAREHR Then
+                        If _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR Then
                             NewStaffMem.PayLevel = strStaff(i)(7)
                         End If
 
-                        If PinCode.PayrollFormat = enmPayrollFormat.FLAREHR OrElse PinCode.PayrollFormat = enmPayrollFormat.ASCENDER Then
+                        If _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
                             NewStaffMem.Gender = strStaff(i)(16)
                         End If
                     End If
-                    If PinCode.PayrollFormat = enmPayrollFormat.Approve_For_Payroll Then
+                    If _softwareSettings.PayrollFormat = enmPayrollFormat.Approve_For_Payroll Then
                         If strStaff(i)(15) <> "" Then
                             NewStaffMem.CentralOverrides.Email = True
                             NewStaffMem.Email = strStaff(i)(15).Trim
@@ -215,7 +215,7 @@ Partial Public Class frmImportMeridianStaff_API
                         End If
                     End If
 
-                    If PinCode.PayrollFormat = enmPayrollFormat.ASCENDER Then
+                    If _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
 
                         ' ASCENDER rate columns start at index 18, one per entry in
                         ' RateColumnNames, and the boolean columns follow them. With 3 rate
@@ -296,7 +296,7 @@ Partial Public Class frmImportMeridianStaff_API
                         ' name in column 1. If neither matches, nothing in the record is updated
                         ' apart from the cleared termination date.
                         Dim nSiteIndex As Integer = -1
-                        If PinCode.PayrollFormat = enmPayrollFormat.ASCENDER Then
+                        If _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
                             nSiteIndex = GarviDex.Sites.IndexOf(strStaff(i)(12))
                         Else
                             nSiteIndex = GarviDex.Sites.IndexOfFullSiteName(strStaff(i)(1))
@@ -333,7 +333,7 @@ Partial Public Class frmImportMeridianStaff_API
                             .BaseHourlyRate = strStaff(i)(6)
 
                             ' In this branch "X" removes the day entry and "." adds it.
-                            If PinCode.PayrollFormat = enmPayrollFormat.TABS AndAlso strStaff(i)(9).Length = 2 Then
+                            If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS AndAlso strStaff(i)(9).Length = 2 Then
                                 Select Case (strStaff(i)(9).Substring(0, 1))
                                     Case "X"
                                         If .NotAllowed.Contains(StringTable.StringTable.GetMessageText(22736)) Then
@@ -354,11 +354,11 @@ Partial Public Class frmImportMeridianStaff_API
                                             .NotAllowed.Add(StringTable.StringTable.GetMessageText(344690))
                                         End If
                                 End Select
-                            ElseIf PinCode.PayrollFormat <> enmPayrollFormat.FLAREHR AndAlso PinCode.PayrollFormat <> enmPayrollFormat.ASCENDER Then
+                            ElseIf _softwareSettings.PayrollFormat <> enmPayrollFormat.FLAREHR AndAlso _softwareSettings.PayrollFormat <> enmPayrollFormat.ASCENDER Then
                                 .AutoPay = (strStaff(i)(7) = "U")
                             End If
 
-                            If PinCode.PayrollFormat = enmPayrollFormat.TABS Then
+                            If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS Then
                                 .ExternalPayrollLoc = strStaff(i)(10)
                             End If
 
@@ -369,7 +369,7 @@ Partial Public Class frmImportMeridianStaff_API
                                 .DOB.Set = False
                             End Try
 
-                            If PinCode.PayrollFormat = enmPayrollFormat.TABS OrElse PinCode.PayrollFormat = enmPayrollFormat.FLAREHR Then
+                            If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR Then
                                 If strStaff(i)(14) <> "" Then
                                     .StartDate.Value = strStaff(i)(14)
                                     .StartDate.Set = True
@@ -378,7 +378,7 @@ Partial Public Class frmImportMeridianStaff_API
                                 End If
                             End If
 
-                            If PinCode.PayrollFormat = enmPayrollFormat.FLAREHR OrElse PinCode.PayrollFormat = enmPayrollFormat.ASCENDER Then
+                            If _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
                                 If strStaff(i)(15) <> "" Then
                                     .CentralOverrides.Email = True
                                     .Email = strStaff(i)(15).Trim
@@ -386,14 +386,14 @@ Partial Public Class frmImportMeridianStaff_API
                                     .CentralOverrides.Email = False
                                 End If
 
-                                If PinCode.PayrollFormat = enmPayrollFormat.FLAREHR Then
+                                If _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR Then
                                     .PayLevel = strStaff(i)(7)
                                 End If
 
                                 .Gender = strStaff(i)(16)
                             End If
 
-                            If PinCode.PayrollFormat = enmPayrollFormat.Approve_For_Payroll Then
+                            If _softwareSettings.PayrollFormat = enmPayrollFormat.Approve_For_Payroll Then
                                 ' For Approve_For_Payroll an existing email is never overwritten.
                                 If .Email = "" Then
                                     If strStaff(i)(15) <> "" Then
@@ -411,7 +411,7 @@ Partial Public Class frmImportMeridianStaff_API
                                 End If
                             End If
 
-                            If PinCode.PayrollFormat = enmPayrollFormat.ASCENDER Then
+                            If _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
                                 If strStaff(i)(8) <> "" AndAlso IsDate(strStaff(i)(8)) Then
                                     .TerminationDate.Set = True
                                     .TerminationDate.Value = strStaff(i)(8)

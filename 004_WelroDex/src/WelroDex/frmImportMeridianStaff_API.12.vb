@@ -96,7 +96,7 @@ Partial Public Class frmImportMeridianStaff_API
                 ' in lstStaff.
                 If strStaff.Length > LastMatchedIndex Then
                     For intCount2 = 0 To lstStoreMapping.Count - 1
-                        If mobjSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
+                        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
                             ' In TABS format the flag field holds location, tab, prefix.
                             tempArray = strStaff(FlagIndex).Split(Chr(9))
                             ' A mapping with a blank prefix matches any prefix. OrElse skips

@@ -24,7 +24,7 @@ Partial Public Class frmImportMeridianStaff_API
         Dim hasData As Boolean = lines.Count <> 0
         ' ALSATIA runs on even with no lines, so the loop is skipped but the roster sweep at the
         ' end still lists every active staff member as departed.
-        If _garviDexSettings.PayrollFormat = enmPayrollFormat.ALSATIA Then hasData = True
+        If _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO Then hasData = True
         If Not hasData Then Return True
 
         Dim siteIndex As Integer = _comodFiles.GarviDex.Sites.IndexOf(site)
@@ -68,7 +68,7 @@ Partial Public Class frmImportMeridianStaff_API
             System.Windows.Forms.Application.DoEvents()
             pbEmployees.Value = lineIndex
 
-            Dim fields As String() = SplitImportLine(lines(lineIndex))
+            Dim fields As String() = convertSplitString(lines(lineIndex))
             ' LastMatchedIndex is the bound every column index used below is checked against. One
             ' short line aborts the whole comparison.
             If fields Is Nothing OrElse fields.Length <= LastMatchedIndex Then
@@ -80,7 +80,7 @@ Partial Public Class frmImportMeridianStaff_API
             Dim lviEmp As New ListViewItem
 
             Dim staffCode As String = fields(FileIndex).Trim
-            If _garviDexSettings.PayrollFormat = enmPayrollFormat.ALSATIA OrElse _garviDexSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN Then
+            If _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN Then
                 If _isImporting Then
                     While staffCode.Length < 5
                         staffCode = StringTable.StringTable.GetMessageText(5324) & staffCode
@@ -102,20 +102,20 @@ Partial Public Class frmImportMeridianStaff_API
 
             ' Only ALSATIA sets this. Other formats leave it False, which decides the auto pay
             ' text at the end of the row.
-            If _garviDexSettings.PayrollFormat = enmPayrollFormat.ALSATIA AndAlso fields(AutoPayColumn) IsNot Nothing Then
+            If _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO AndAlso fields(AutoPayColumn) IsNot Nothing Then
                 isAutoPay = fields(AutoPayColumn).Trim.ToUpper = StringTable.StringTable.GetMessageText(345198)
             End If
 
             Dim payGroup As String = ""
 
 
-            If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ALSATIA Then
+            If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO Then
                 payGroup = modAlsatiaCustomMapping.GetAlsatiaPayGroupNew(fields(FlagIndex), fields(GroupColumn), fields(LocationCodeColumn), fields(AlsatiaGroupColumn))
-            ElseIf _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN OrElse _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES Then
+            ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES Then
                 payGroup = _comodFiles.GlobalSettings.MeridianGroupTranslate(_selectedPayGroup, fields(GroupColumn), fields(LocationCodeColumn))
-            ElseIf _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
+            ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
                 payGroup = _comodFiles.GlobalSettings.AttacheGroupTranslate(_selectedPayGroup, fields(GroupColumn), fields(LocationCodeColumn))
-            ElseIf _garviDexSettings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _garviDexSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
+            ElseIf _softwareSettings.PayrollFormat = enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.ASCENDER Then
                 payGroup = fields(PayGroupColumn)
             ElseIf groupNames.Contains(fields(GroupColumn)) Then
                 payGroup = fields(GroupColumn)
@@ -124,7 +124,7 @@ Partial Public Class frmImportMeridianStaff_API
             ' Only the first word of the file's first name is kept and compared.
             Dim firstName As String = fields(FirstNameColumn).Split(New Char() {" "})(0)
 
-            If _garviDexSettings.PayrollFormat <> modEnums.enmPayrollFormat.TABS Then
+            If _softwareSettings.PayrollFormat <> modEnums.enmPayrollFormat.TABS Then
                 For mappingIndex = 0 To storeMappings.Count - 1
                     If storeMappings(mappingIndex).MeridianLocation = fields(FlagIndex) Then
                         If storeMappings(mappingIndex).Prefix = "" Then Exit For
@@ -153,7 +153,7 @@ Partial Public Class frmImportMeridianStaff_API
 
                 If fields(TerminationDateColumn).Trim <> "" Then
                     ' have leaver
-                    Dim leaverIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(existingStaff, site, staffCode, False, _garviDexSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO, False)
+                    Dim leaverIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(existingStaff, site, staffCode, False, _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO, False)
                     If leaverIndex = -1 Then
                         ' don't do anything -- staff not on roster
                         addToList = False
@@ -183,7 +183,7 @@ Partial Public Class frmImportMeridianStaff_API
                             lviEmp.BackColor = Color.Red
                         End If
                     Else
-                        Dim staffIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(existingStaff, site, staffCode, False, _garviDexSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO, False)
+                        Dim staffIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(existingStaff, site, staffCode, False, _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO, False)
                         ' New staff with no end date are checked for import by default.
                         If staffIndex = -1 Then
                             If fields(TerminationDateColumn).Trim = "" Then
@@ -223,9 +223,9 @@ Partial Public Class frmImportMeridianStaff_API
                                     If Format(existing.BaseHourlyRate, StringTable.StringTable.GetMessageText(4932)) <> Format(CSng(fields(HourlyRateColumn)), StringTable.StringTable.GetMessageText(4932)) Then changed = True
                                 Catch
                                 End Try
-                                If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ALSATIA AndAlso existing.AutoPay <> (fields(AutoPayColumn).Trim.ToUpper = StringTable.StringTable.GetMessageText(345198)) Then changed = True
+                                If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO AndAlso existing.AutoPay <> (fields(AutoPayColumn).Trim.ToUpper = StringTable.StringTable.GetMessageText(345198)) Then changed = True
 
-                                If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
+                                If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
                                     Dim locationParts As String() = fields(FlagIndex).Split(New Char() {vbTab})
                                     If locationParts.Length > 1 Then
                                         If existing.ExternalPayrollLoc <> locationParts(1) Then changed = True
@@ -238,11 +238,11 @@ Partial Public Class frmImportMeridianStaff_API
                                     If (Not existing.NotAllowed.Contains(StringTable.StringTable.GetMessageText(344690))) <> (CStr(fields(AutoPayColumn).Chars(1)) = StringTable.StringTable.GetMessageText(12138)) Then changed = True
                                 End If
 
-                                If (_garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE OrElse _garviDexSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ALSATIA) Then
+                                If (_softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO) Then
 
                                     Dim hasBirthDate As Boolean = False
                                     Try
-                                        If _garviDexSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ALSATIA Then
+                                        If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO Then
                                             birthDate = CDate(fields(BirthDateColumn))
                                             hasBirthDate = True
                                         Else
@@ -262,9 +262,9 @@ Partial Public Class frmImportMeridianStaff_API
                                         If existing.DOB.Value.Date <> birthDate.Date Then changed = True
                                     End If
 
-                                    If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE OrElse _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
+                                    If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
                                         If (existing.StartDate.Set AndAlso existing.StartDate.Value.ToString(StringTable.StringTable.GetMessageText(12760)) <> fields(AutoPayColumn).Substring(12)) OrElse (Not existing.StartDate.Set AndAlso fields(AutoPayColumn).Substring(12) <> "") Then changed = True
-                                    ElseIf _garviDexSettings.PayrollFormat = enmPayrollFormat.ALSATIA Then
+                                    ElseIf _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO Then
                                         ' The dates are compared only when the file value parses.
                                         ' A roster with no start date and any non-empty file value
                                         ' marks a change.
@@ -305,7 +305,7 @@ Partial Public Class frmImportMeridianStaff_API
                 Dim locationCode As String = ""
 
 
-                If _garviDexSettings.PayrollFormat = enmPayrollFormat.TABS Then
+                If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS Then
                     Dim locationParts As String() = fields(FlagIndex).Split(New Char() {vbTab})
                     If locationParts.Length > 1 Then
                         locationCode = locationParts(1)
@@ -316,10 +316,10 @@ Partial Public Class frmImportMeridianStaff_API
                 End If
 
 
-                If _garviDexSettings.PayrollFormat = enmPayrollFormat.ATTACHE_SINGLE_FILE Then
+                If _softwareSettings.PayrollFormat = enmPayrollFormat.ATTACHE_SINGLE_FILE Then
                     birthDateText = fields(AutoPayColumn)
 
-                ElseIf _garviDexSettings.PayrollFormat = enmPayrollFormat.TABS Then
+                ElseIf _softwareSettings.PayrollFormat = enmPayrollFormat.TABS Then
 
                     birthDateText = fields(AutoPayColumn).Substring(2, 10)
 
@@ -328,7 +328,7 @@ Partial Public Class frmImportMeridianStaff_API
                     End If
                 End If
 
-                If _garviDexSettings.PayrollFormat = enmPayrollFormat.ALSATIA Then
+                If _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO Then
 
                     If fields(BirthDateColumn) <> "" Then
                         birthDateText = fields(BirthDateColumn)
@@ -344,7 +344,7 @@ Partial Public Class frmImportMeridianStaff_API
                 Dim emailText As String = If(EmailColumn < 0, "", fields(EmailColumn))
 
 
-                If _garviDexSettings.PayrollFormat = enmPayrollFormat.TABS Then
+                If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS Then
                     extraCodeOne = fields(ExtraCodeOneColumn)
                     extraCodeTwo = fields(ExtraCodeTwoColumn)
                 End If
@@ -376,7 +376,7 @@ Partial Public Class frmImportMeridianStaff_API
         ' Only these formats list roster staff missing from the sheet. The check covers active
         ' non-contractors whose first site is this site. They get yesterday as termination date
         ' and their unpadded code.
-        If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ALSATIA OrElse _garviDexSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN OrElse _garviDexSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES OrElse _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
+        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
             For staffItemIndex = 0 To existingStaff.Items.Count - 1
                 If Not StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.IsTerminated(existingStaff.Items(staffItemIndex)) Then
                     If Not existingStaff.Items(staffItemIndex).IsContractor Then

@@ -80,7 +80,7 @@ Partial Public Class frmImportMeridianStaff_API
             indexes.Clear()
             subRateIndexes.Clear()
             allowanceIndexes.Clear()
-            ArrayLines = SMy5ayxP0Vg(ValidFullnames(iCounter))
+            ArrayLines = convertSplitString(ValidFullnames(iCounter))
 
             ' A row with too few fields to reach LastMatchedIndex stops the whole run and returns
             ' False. Items already added to lvStaff stay there.
@@ -131,9 +131,9 @@ Partial Public Class frmImportMeridianStaff_API
                 End If
             Else
                 ' Get Row of relevant staff defined by ext code
-                iEmployeeIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(GarviDexStaff, SiteName, strExternalPayrollCode, oGarviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER, False, False)
+                iEmployeeIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(GarviDexStaff, SiteName, strExternalPayrollCode, _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER, False, False)
 
-                If oGarviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+                If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
 
                     ' These lists are rebuilt per row only in Ascender format, and they are read
                     ' only under that format.
@@ -322,7 +322,7 @@ Partial Public Class frmImportMeridianStaff_API
                                 End If
                             End If
 
-                            If oGarviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
+                            If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
                                 If .PayLevel <> ArrayLines(PayLevelColumn) Then
                                     blRateChange = True
                                     indexes.Add(PayLevelColumn)
@@ -330,7 +330,7 @@ Partial Public Class frmImportMeridianStaff_API
                                 End If
                             End If
 
-                            If oGarviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER AndAlso Cloud.Session.modSession.Username <> "USR9000" Then
+                            If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER AndAlso Cloud.Session.modSession.Username <> "USR9000" Then
 
                                 ' if the group is still the same, but just a single field has changed, it will import anyway
                                 ' but ideally we need to check that this employee is using that field
@@ -440,7 +440,7 @@ Partial Public Class frmImportMeridianStaff_API
                                     lvItem.ToolTipText = strAllowances
                                 End If
 
-                                If oGarviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+                                If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
                                     If .Sites.Count > 1 Then
                                         ' The loop starts at 1, so the first entry of .Sites is
                                         ' never collected. The ContainsKey check is needed because
@@ -448,7 +448,7 @@ Partial Public Class frmImportMeridianStaff_API
                                         ' throws on a repeated key.
                                         For lngCounter As Integer = 1 To .Sites.Count - 1
 
-                                            If _comodFiles.GarviDex.Sites(.Sites(lngCounter)) <> -1 Then
+                                            If _comodFiles.GarviDex.Sites.IndexOf(.Sites(lngCounter)) <> -1 Then
 
                                                 Dim indexMYOB As Integer = _globalSettings.MYOB.IndexOfCompanyFile(.Sites(lngCounter))
 
@@ -500,14 +500,14 @@ Partial Public Class frmImportMeridianStaff_API
                 lvItem.SubItems.Add(strStartDate, lvItem.ForeColor, If(indexes.Contains(StartDateColumn), Color.Orange, lvItem.BackColor), lvItem.Font)
                 lvItem.SubItems.Add(strPayGroup, lvItem.ForeColor, If(indexes.Contains(PayGroupColumn), Color.Orange, lvItem.BackColor), lvItem.Font)
 
-                If oGarviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
+                If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
                     lvItem.SubItems.Add(ArrayLines(PayLevelColumn), lvItem.ForeColor, If(indexes.Contains(PayLevelColumn), Color.Orange, lvItem.BackColor), lvItem.Font)
                 End If
 
                 lvItem.SubItems.Add(ArrayLines(TerminationDateColumn), lvItem.ForeColor, If(indexes.Contains(TerminationDateColumn), Color.Orange, lvItem.BackColor), lvItem.Font)
                 lvItem.SubItems.Add(ArrayLines(GenderColumn), lvItem.ForeColor, If(indexes.Contains(GenderColumn), Color.Orange, lvItem.BackColor), lvItem.Font)
 
-                If oGarviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+                If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
 
                     'Display Other Alt Rate
                     For lngCounter As Integer = 0 To RateColumns.Count - 1

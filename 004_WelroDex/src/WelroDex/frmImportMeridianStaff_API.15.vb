@@ -38,7 +38,7 @@ Partial Public Class frmImportMeridianStaff_API
             lvwStaff.Items(x).Checked = True
         Next x
         AddHandler lvwStaff.ItemChecked, AddressOf OnStaffItemChecked
-        UpdateActionCounts()
+        analyzeStaff()
     End Sub
 
     Private Sub btnUntick_Click(sender As Object, e As EventArgs)
@@ -49,7 +49,7 @@ Partial Public Class frmImportMeridianStaff_API
             lvwStaff.Items(x).Checked = False
         Next x
         AddHandler lvwStaff.ItemChecked, AddressOf OnStaffItemChecked
-        UpdateActionCounts()
+        analyzeStaff()
     End Sub
 
     Private Sub RefreshBlueHighlights(sender As Object, e As EventArgs)
@@ -63,7 +63,7 @@ Partial Public Class frmImportMeridianStaff_API
         Next x
 
         AddHandler lvwStaff.ItemChecked, AddressOf OnStaffItemChecked
-        UpdateActionCounts()
+        analyzeStaff()
     End Sub
 
     Private Sub PaintRowBackColors(sender As Object, e As EventArgs)
@@ -76,7 +76,7 @@ Partial Public Class frmImportMeridianStaff_API
         Next x
 
         AddHandler lvwStaff.ItemChecked, AddressOf OnStaffItemChecked
-        UpdateActionCounts()
+        analyzeStaff()
     End Sub
 
     Private Sub ResetRowBackColors(sender As Object, e As EventArgs)
@@ -88,7 +88,7 @@ Partial Public Class frmImportMeridianStaff_API
         Next x
 
         AddHandler lvwStaff.ItemChecked, AddressOf OnStaffItemChecked
-        UpdateActionCounts()
+        analyzeStaff()
     End Sub
 
     Private Sub BuildPayGroupColumns(sender As Object, e As EventArgs)
@@ -105,7 +105,7 @@ Partial Public Class frmImportMeridianStaff_API
 
         ' Only the ASCENDER format gets extra columns; other formats just record the pay group in
         ' effect now.
-        If _payrollSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
             For x = 0 To _awardGroups.Count - 1
                 lclsGroup = CType(GetGroupAt(_awardGroups.Values(x), Now), clGroups.clPayGroup)
                 ' This loop does not use y, so each group's columns are visited once per sub-group
@@ -154,7 +154,7 @@ Partial Public Class frmImportMeridianStaff_API
         ' While ImportOk is set, check changes leave the action counts as they are.
         If ImportOk Then Exit Sub
 
-        UpdateActionCounts()
+        analyzeStaff()
 
     End Sub
 
@@ -168,7 +168,7 @@ Partial Public Class frmImportMeridianStaff_API
         Next x
 
         AddHandler lvwStaff.ItemChecked, AddressOf OnStaffItemChecked
-        UpdateActionCounts() ' update the label counts
+        analyzeStaff() ' update the label counts
     End Sub
 
 End Class

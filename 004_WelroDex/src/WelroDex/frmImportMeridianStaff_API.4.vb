@@ -30,14 +30,14 @@ Partial Public Class frmImportMeridianStaff_API
 
         ' _isImporting is False for TABS, ATTACHE_SINGLE_FILE,
         ' MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES and FLAREHR, and True for every other format.
-        Select Case _payrollConfig.PayrollFormat
+        Select Case _softwareSettings.PayrollFormat
             Case modEnums.enmPayrollFormat.TABS, modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE, modEnums.enmPayrollFormat.MICROPAY_MERIDIAN_NON_NUMERIC_STAFF_CODES, modEnums.enmPayrollFormat.FLAREHR
                 _isImporting = False
             Case Else
                 _isImporting = True
         End Select
 
-        If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
+        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
             ' The LANDMARK client ID must be a nonzero integer because it becomes the dialog's
             ' default extension and part of its filter.
             If Not Integer.TryParse(_comodFiles.GarviDex.TABSClientID, 0) OrElse CDbl(_comodFiles.GarviDex.TABSClientID) = 0 Then
@@ -51,11 +51,11 @@ Partial Public Class frmImportMeridianStaff_API
             _hasChanges = True
         End If
 
-        If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
+        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
             ofdMain.Title = StringTable.StringTable.GetMessageText(339474)
             ofdMain.DefaultExt = CStr(LookupByIndex(339568))
             ofdMain.Filter = CStr(LookupByIndex(339578))
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
             ofdMain.Title = CStr(LookupByIndex(339670))
             ofdMain.DefaultExt = StringTable.StringTable.GetMessageText(339752)
             ofdMain.Filter = StringTable.StringTable.GetMessageText(339762)
@@ -63,12 +63,12 @@ Partial Public Class frmImportMeridianStaff_API
             ' accrual layout exists.
             CType(GetBranchToAccrualImportCheckBox(Me), Control).Visible = (_comodFiles.GlobalSettings.ListOF_CustomAccrualImportLayout.Count > 0)
             CType(GetBranchToAccrualImportCheckBox(Me), CheckBox).Checked = _comodFiles.GlobalSettings.ListOF_CustomAccrualImportLayout.Count > 0
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
             ofdMain.Title = CStr(LookupByIndex(339848))
             ofdMain.DefaultExt = _comodFiles.GarviDex.TABSClientID
             ofdMain.Filter = CStr(LookupByIndex(339930)) & _comodFiles.GarviDex.TABSClientID & StringTable.StringTable.GetMessageText(339974) & _comodFiles.GarviDex.TABSClientID & CStr(LookupByIndex(339992))
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR OrElse _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
-            ofdMain.Title = CStr(LookupByIndex(340034)) & If(_payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR, CStr(LookupByIndex(140890)), StringTable.StringTable.GetMessageText(133298)) & StringTable.StringTable.GetMessageText(340070)
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+            ofdMain.Title = CStr(LookupByIndex(340034)) & If(_softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR, CStr(LookupByIndex(140890)), StringTable.StringTable.GetMessageText(133298)) & StringTable.StringTable.GetMessageText(340070)
             ofdMain.DefaultExt = CStr(LookupByIndex(340104))
             ofdMain.Filter = CStr(LookupByIndex(340114))
 
@@ -89,13 +89,13 @@ Partial Public Class frmImportMeridianStaff_API
             lvwStaff.Columns.Add(StaffArgument)
             lvwStaff.Columns.Add(ArchiveArgument)
             lvwStaff.Columns.Add(DateArgument)
-            If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
+            If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
                 lvwStaff.Columns.Add(RegionArgument)
             End If
             lvwStaff.Columns.Add(OutputArgument)
-            lvwStaff.Columns.Add(StatusArgument)
+            lvwStaff.Columns.Add(GenderArgument)
 
-            If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+            If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
                 RateColumnNames.Sort()
                 BooleanColumnNames.Sort()
                 For iCol As Integer = 0 To RateColumnNames.Count - 1
@@ -111,7 +111,7 @@ Partial Public Class frmImportMeridianStaff_API
             btnImportBens.Visible = False
             Label4.Visible = False
             lblDelete.Visible = False
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN Then
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN Then
             CType(GetBranchToAccrualImportCheckBox(Me), Control).Visible = True
             CType(GetBranchToAccrualImportCheckBox(Me), CheckBox).Checked = True
         End If
@@ -141,21 +141,21 @@ Partial Public Class frmImportMeridianStaff_API
 
         sLine = ""
 
-        sHeaders = _comodFiles.GlobalSettings.GetSiteListFromStoreMappings(_payrollConfig.PayrollFormat)
+        sHeaders = _comodFiles.GlobalSettings.GetSiteListFromStoreMappings(_softwareSettings.PayrollFormat)
 
-        If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
+        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
             sLine = BuildStaffImportReport()
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
-            sLine = ReadLandmarkFile()
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.LANDMARK Then
+            sLine = BuildStaffImportList()
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
             sLine = ReadAttacheFile()
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
             ' FLAREHR and ASCENDER do not use the store-mapping site list. The reader refills
             ' sHeaders and SiteCompanyFiles from the file, so every header must end up as a key in
             ' SiteCompanyFiles.
             sHeaders.Clear()
             sLine = ReadFlareHrFile(sHeaders, SiteCompanyFiles)
-        ElseIf _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+        ElseIf _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
             sHeaders.Clear()
             sLine = ReadAscenderFile(sHeaders, SiteCompanyFiles)
         Else
@@ -177,7 +177,7 @@ Partial Public Class frmImportMeridianStaff_API
         ' pairs and blank lines never produce empty rows. Element 0 is the header line.
         sPells = sLine.Split(Global.Microsoft.VisualBasic.ControlChars.CrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
 
-        If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR OrElse _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
             ' FLAREHR and ASCENDER headers go through ParseArguments and other formats through
             ' ParseCommandLine. A header that is rejected closes the form before any staff are
             ' read.
@@ -188,7 +188,7 @@ Partial Public Class frmImportMeridianStaff_API
         Else
             ' For MICROPAY_MERIDIAN the import file name and archive column are set before the
             ' header is parsed.
-            If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN Then
+            If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN Then
                 _importFileName = CStr(LookupByIndex(101256))
                 ArchiveArgument = StringTable.StringTable.GetMessageText(340226)
             End If
@@ -254,11 +254,11 @@ Partial Public Class frmImportMeridianStaff_API
             ' A site whose staff cannot be read is skipped, and its rows are left out of iMatched.
             If _comodSerialise.ReadStaff(Me, _comodMain.gbUsingSiteLevelDepartments, False, sHeaders(siteCounter), Nothing, StaffList, StaffList_WrongStore, True, False, False, False, True, False, True, Nothing, False) Then
 
-                siteMapping = _comodFiles.GlobalSettings.GetMeridienLocations(sHeaders(siteCounter), _payrollConfig.PayrollFormat, _globalSettings.MYOB)
+                siteMapping = _comodFiles.GlobalSettings.GetMeridienLocations(sHeaders(siteCounter), _softwareSettings.PayrollFormat, _globalSettings.MYOB)
                 siteLines = New List(Of String)
 
-                If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR OrElse _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
-                    siteLines = GetRowsForCompanyFile(SiteCompanyFiles(sHeaders(siteCounter)), sRows)
+                If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR OrElse _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
+                    siteLines = getMeridianRate(SiteCompanyFiles(sHeaders(siteCounter)), sRows)
                     ' iMatched adds up rows matched for each site. If a row matches two sites, it
                     ' is counted twice.
                     iMatched += siteLines.Count
@@ -269,7 +269,7 @@ Partial Public Class frmImportMeridianStaff_API
                         Exit Sub
                     End If
                 Else
-                    siteLines = GetRowsForLocations(siteMapping, sRows)
+                    siteLines = getWagelochLocationStaff(siteMapping, sRows)
                     iMatched += siteLines.Count
                     If Not ImportMeridianStaff(StaffList, StaffList_WrongStore, siteLines, siteMapping, sHeaders(siteCounter), Nothing, bOverride) Then
                         Close()
@@ -307,14 +307,14 @@ Partial Public Class frmImportMeridianStaff_API
             If CType(GetBranchToAccrualImportCheckBox(Me), CheckBox).Checked Then
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(340722), MsgBoxStyle.YesNo, LookupByIndex(143256)) = Windows.Forms.DialogResult.Yes Then
                     If AppSettings.ControlHelpers.CaptureInProgress Then
-                        frmNewLook = New frmNewLookImportAccruals(_canEditStaff, True, _payrollConfig, _globalSettings, Me)
+                        frmNewLook = New frmNewLookImportAccruals(_canEditStaff, True, _softwareSettings, _globalSettings, Me)
                         SetTextBoxText(GetFileToImportTextBox(frmNewLook), ofdMain.FileName)
                         If Not frmNewLook.IsDisposed Then
                             frmNewLook.Enabled = True
                             frmNewLook.ShowDialog(Me)
                         End If
                     Else
-                        frmAccruals = New frmImportAccruals(_canEditStaff, True, _payrollConfig, _globalSettings, Me)
+                        frmAccruals = New frmImportAccruals(_canEditStaff, True, _softwareSettings, _globalSettings, Me)
                         SetTextBoxText(GetFileToImportTextBox(frmAccruals), ofdMain.FileName)
                         If Not frmAccruals.IsDisposed Then
                             frmAccruals.Enabled = True
@@ -328,7 +328,7 @@ Partial Public Class frmImportMeridianStaff_API
                 Try
                     ' Only a TABS file is sent to the recycle bin. Errors while deleting are
                     ' ignored.
-                    If _payrollConfig.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
+                    If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
                         My.Computer.FileSystem.DeleteFile(ofdMain.FileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
                     End If
                 Catch ex As Exception
@@ -341,10 +341,10 @@ Partial Public Class frmImportMeridianStaff_API
             End If
         End If
 
-        RefreshStaffTotals()
+        analyzeStaff()
         HideBaseRate()
 
-        _importOk = False
+        ImportOk = False
 
         AddHandler lvwStaff.ItemChecked, AddressOf OnStaffItemChecked
 

@@ -15,7 +15,7 @@ Partial Public Class frmImportMeridianStaff_API
 
     Private Function BuildTabDelimitedRoster(strE2Cards As List(Of String)) As String
         ' Only the TABS payroll format gets this header. Any other format returns an empty string.
-        If _GarviDexSettings.PayrollFormat <> enmPayrollFormat.TABS Then Return ""
+        If _softwareSettings.PayrollFormat <> enmPayrollFormat.TABS Then Return ""
         Dim strO As String = "*"
 
         Dim lstSites As New List(Of String)
@@ -47,7 +47,7 @@ Partial Public Class frmImportMeridianStaff_API
     Private Sub AddStaffListItem(strSiteName As String, strTime As String, strLastName As String, strFirstName As String, strEmpNo As String,
                                         fHours As Single, bFailed As Boolean, dPayrollEndDate As Date, strTime2 As String)
         ' the reason I'm passing the pay period end date and not the pay period number is because there's some issue with some other peoples pay periods.
-        Dim lstItem2 As ListViewItem = lstImportedTimes.Items.Add(ChrW(160))
+        Dim lstItem2 As ListViewItem = lvwStaff.Items.Add(ChrW(160))
         lstItem2.Checked = True
         lstItem2.BackColor = Color.Orange
         lstItem2.Tag = New StaffRecord2(strSiteName, dPayrollEndDate, False, False, "", "", strTime2, "", "",

@@ -19,7 +19,7 @@ Partial Public Class frmImportMeridianStaff_API
         ' A load failure returns before the import folder is touched. Later failures return ""
         ' after the folder has already been replaced.
         Try
-            doc.Load(dlgOpen.FileName)
+            doc.Load(ofdMain.FileName)
         Catch ex As Exception
             MessageBox.Show(Me, CStr(LookupByIndex(26248)) & ex.Message, CStr(LookupByIndex(143256)))
             Return ""
@@ -35,7 +35,7 @@ Partial Public Class frmImportMeridianStaff_API
             My.Computer.FileSystem.DeleteDirectory(_comodFiles.Paths.Import(modSession.Host, modSession.Username), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         End If
 
-        My.Computer.FileSystem.CopyFile(dlgOpen.FileName, _comodFiles.Paths.Import(modSession.Host, modSession.Username) & StringTable.StringTable.GetMessageText(17466) & dateStamp & StringTable.StringTable.GetMessageText(341324) & Format(currentDate, StringTable.StringTable.GetMessageText(135412)), True)
+        My.Computer.FileSystem.CopyFile(ofdMain.FileName, _comodFiles.Paths.Import(modSession.Host, modSession.Username) & StringTable.StringTable.GetMessageText(17466) & dateStamp & StringTable.StringTable.GetMessageText(341324) & Format(currentDate, StringTable.StringTable.GetMessageText(135412)), True)
 
         My.Computer.FileSystem.WriteAllText(_comodFiles.Paths.Import(modSession.Host, modSession.Username) & CStr(LookupByIndex(17466)) & dateStamp & CStr(LookupByIndex(341346)) & Format(currentDate, StringTable.StringTable.GetMessageText(135412)), CStr(LookupByIndex(341360)) & _comodFiles.Access.UserName, False, Encoding.ASCII)
 

@@ -122,6 +122,40 @@ Partial Public Class frmImportMeridianStaff_API
         Return FileCheck
     End Function
 
+    ''' <summary>
+    ''' The single Attache file is read whole; "" when it cannot be read.
+    ''' </summary>
+    Private Function ReadAttacheFile() As String
+        Dim NoStaff As Boolean
+        Return ReadSettingSafely(NoStaff)
+    End Function
+
+    Private Function ReadFlareHrFile(ByVal SiteNames As List(Of String), ByVal CompanyFiles As SortedList(Of String, String)) As String
+        Return ReadCompanyFileImport(SiteNames, CompanyFiles)
+    End Function
+
+    Private Function ReadAscenderFile(ByVal SiteNames As List(Of String), ByVal CompanyFiles As SortedList(Of String, String)) As String
+        Return ReadCompanyFileImport(SiteNames, CompanyFiles)
+    End Function
+
+    ''' <summary>
+    ''' Reads the chosen file and lists each site that has a company file in the payroll settings,
+    ''' keyed by site name, with the company file that the file's rows carry as its value.
+    ''' </summary>
+    Private Function ReadCompanyFileImport(ByVal SiteNames As List(Of String), ByVal CompanyFiles As SortedList(Of String, String)) As String
+        Dim NoStaff As Boolean
+        Dim FileCheck As String = ReadSettingSafely(NoStaff)
+        If FileCheck = "" Then Return ""
+
+        For Each coFile In _globalSettings.MYOB.CompanyFiles
+            If coFile.CompanyFile <> "" AndAlso _comodFiles.GarviDex.Sites.IndexOf(coFile.SiteName) <> -1 AndAlso Not CompanyFiles.ContainsKey(coFile.SiteName) Then
+                CompanyFiles.Add(coFile.SiteName, coFile.CompanyFile)
+                SiteNames.Add(coFile.SiteName)
+            End If
+        Next
+
+        Return FileCheck
+    End Function
     Private Function BuildStaffImportList() As String
         Dim StaffList As String = ""
         Dim FileLines() As String

@@ -140,7 +140,7 @@ Partial Public Class frmImportMeridianStaff_API
         End If
 
         ' The department column is required only for payroll format 0.
-        If _settings.PayrollFormat = 0 Then
+        If _softwareSettings.PayrollFormat = 0 Then
 
             If Me.DepartmentColumn = -1 Then
                 modMessageBox.Show(Me, CStr(LookupByIndex(343680)) & _deptSwitch & " column not identified.", "BridaTo")

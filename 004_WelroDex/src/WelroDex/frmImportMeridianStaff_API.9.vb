@@ -137,7 +137,7 @@ Partial Public Class frmImportMeridianStaff_API
 
         ' Pay level is required only for the FLAREHR format. For any other format PayLevelColumn
         ' can stay -1 after a True return, so code reading it must allow for that.
-        If pclsSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
+        If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.FLAREHR Then
             If PayLevelColumn = -1 Then
                 MessageBox.modMessageBox.Show(Me, StringResources2.StringTable.GetMessageText(343680) & RegionArgument & StringResources2.StringTable.GetMessageText(343716), StringResources2.StringTable.GetMessageText(143256))
                 Return False

@@ -15,20 +15,21 @@ Partial Class frmImportMeridianStaff_API
     Friend WithEvents lblDelete As System.Windows.Forms.Label
     Friend WithEvents lblUpdate As System.Windows.Forms.Label
     Friend WithEvents lblCreate As System.Windows.Forms.Label
-    Friend WithEvents _Label4 As System.Windows.Forms.Label
-    Friend WithEvents _Label3 As System.Windows.Forms.Label
-    Friend WithEvents _Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents colAutoPay As System.Windows.Forms.ColumnHeader
     Friend WithEvents colBaseRate As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colPayGroup As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colDepartment As System.Windows.Forms.ColumnHeader
     Friend WithEvents colFirstName As System.Windows.Forms.ColumnHeader
     Friend WithEvents colSurname As System.Windows.Forms.ColumnHeader
     Friend WithEvents colCode As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colStore As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colStores As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAction As System.Windows.Forms.ColumnHeader
-    Friend WithEvents _Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents btnImportBens As New System.Windows.Forms.Button
 
 End Class
 End Namespace

@@ -39,5 +39,40 @@ Partial Public Class frmImportMeridianStaff_API
     ''' </summary>
     Private Shared _defaultInstance As frmImportMeridianStaff_API 'Singleton instanciation
 
+    Friend Shared Function LookupByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub SetTextBoxText(ByVal textBox As Object, ByVal text As Object)
+        Global.WelroDex.Xero.modXero.SetTextBoxText(textBox, text)
+    End Sub
+
+    Friend Shared Function GetBranchToAccrualImportCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportMeridianStaff_API).chkBranchToAccrualImport
+    End Function
+
+    Friend Shared Function GetCreateLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportMeridianStaff_API).lblCreate
+    End Function
+
+    Friend Shared Function GetDeleteLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportMeridianStaff_API).lblDelete
+    End Function
+
+    Friend Shared Function GetInvalidLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportMeridianStaff_API).lblInvalid
+    End Function
+
+    Friend Shared Function GetUpdateLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportMeridianStaff_API).lblUpdate
+    End Function
+
+    Friend Shared Function IsSystemEngineer(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function GetFileToImportTextBox(ByVal target As Object) As Object
+        Return Global.WelroDex.frmImportAccruals.GetFileToImportTextBox(target)
+    End Function
 End Class
 End Namespace

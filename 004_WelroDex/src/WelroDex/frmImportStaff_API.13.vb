@@ -23,7 +23,7 @@ Partial Public Class frmImportStaff_API
         Dim MyAdvancedSettings As clGlobalSettings.MyobSettings.clMYOBAdvanced
         Dim e As String
 
-        Dim MyDeserialisedMyobResult As clDB_Reckon_Hosted.QbxmlSession
+        Dim MyDeserialisedMyobResult As clDB_Reckon_Hosted.QBXML
         Dim MyEmployee As clDB_Reckon_Hosted.EmployeeRet
         Dim MyLastIndex As Integer
         Dim MyLastEarning As Integer
@@ -49,7 +49,7 @@ Partial Public Class frmImportStaff_API
         Dim blnGenderMatches As Boolean
         Dim blnStartDateMatches As Boolean
 
-        Dim MyDeserialisedSupplierResult As clDB_Reckon_Hosted.QbxmlSession
+        Dim MyDeserialisedSupplierResult As clDB_Reckon_Hosted.QBXML
         Dim MySuppliers As List(Of ReckonApiBridge.VendorSummary)
         Dim MyLastSupplier As Integer
         Dim strCompanyName As String
@@ -112,7 +112,7 @@ Partial Public Class frmImportStaff_API
 
                 If e <> "" Then
 
-                    MyDeserialisedMyobResult = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QbxmlSession)(e)
+                    MyDeserialisedMyobResult = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QBXML)(e)
 
                     ' A negative status code is an error response and loads nothing. A non-numeric
                     ' code makes CDbl throw into the outer handler.
@@ -329,7 +329,7 @@ Partial Public Class frmImportStaff_API
 
                     If e <> "" Then
 
-                        MyDeserialisedSupplierResult = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QbxmlSession)(e)
+                        MyDeserialisedSupplierResult = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QBXML)(e)
 
                         ' For suppliers, the record list is checked before the status code, the
                         ' reverse of the employee order.

@@ -13,7 +13,7 @@ Partial Public Class frmImportStaff_API
     ''' name are added as new rows. Matched staff are added only when the checks below find a
     ''' difference. The last value in each row is False for new staff and True for matched staff.
     ''' </summary>
-    Private Sub ShowPayCodeMappings()
+    Private Sub ImportStaffFromQuickBooks()
         Dim lsQBRequest As Interop.QBFC10.IMsgSetRequest
         Dim lsQBSessionManager As Interop.QBFC10.QBSessionManager
         Dim lsQBResponse As Interop.QBFC10.IMsgSetResponse

@@ -15,14 +15,23 @@ Partial Class frmImportStaff_API
     Protected WithEvents Label9 As System.Windows.Forms.Label
     Protected WithEvents nudPayGroupMappings As System.Windows.Forms.NumericUpDown
     Friend WithEvents pbrXero As System.Windows.Forms.ProgressBar
+    ' Repeats lblRegister of frmImportStaff_API.2.vb (line 10) under its backing-field name; the designer copy is built.
+#If False Then
     Protected WithEvents _lblRegister As System.Windows.Forms.Label
+#End If
     Protected WithEvents lblMatchEmployeeBy As System.Windows.Forms.Label
     Protected WithEvents rdoNames As System.Windows.Forms.RadioButton
     Protected WithEvents rdoPayrollCode As System.Windows.Forms.RadioButton
     Protected WithEvents Panel1 As System.Windows.Forms.Panel
+    ' Repeats lblUpdate of frmImportStaff_API.2.vb (line 9) under its backing-field name; the designer copy is built.
+#If False Then
     Protected WithEvents _lblUpdate As System.Windows.Forms.Label
+#End If
     Protected WithEvents UctGridConvertedData As WelroDex.uctGrid
+    ' Repeats Panel2 of frmImportStaff_API.2.vb (line 8) under its backing-field name; the designer copy is built.
+#If False Then
     Protected WithEvents _Panel2 As System.Windows.Forms.Panel
+#End If
     Protected WithEvents chkSelGreen As System.Windows.Forms.CheckBox
     Protected WithEvents chkSelBlue As System.Windows.Forms.CheckBox
     Protected WithEvents lblStartDate As System.Windows.Forms.Label

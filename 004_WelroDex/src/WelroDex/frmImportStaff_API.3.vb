@@ -29,6 +29,13 @@ Partial Public Class frmImportStaff_API
 
 #Region "Common Code"
 
+    ''' <summary>
+    ''' For the new-look form built on this one, which sets the fields itself.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Public Sub New(RunningParallel As Boolean, GarvidexSettings As clGarviDexSettings, Mappings As clGlobalSettings.MyobSettings)
         InitializeComponent()
         ' Parameters share the field names, so Me. is needed here; without it each line would

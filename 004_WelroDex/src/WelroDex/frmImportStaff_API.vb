@@ -95,5 +95,184 @@ Partial Public Class frmImportStaff_API
         MyBase.Dispose(disposing)
     End Sub
 
+    Friend Shared Function GetResourceItem(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub ClearStringList(ByVal list As Object)
+        Global.WelroDex.frmMultiSiteTimeSheets.ClearStringList(list)
+    End Sub
+
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function ConvertToText(ByVal value As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertToText(value)
+    End Function
+
+    Friend Shared Function CountStrings(ByVal a As Object) As Integer
+        Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.CountStrings(a)
+    End Function
+
+    Friend Shared Function GetComboText(ByVal target As Object) As Object
+        Return Global.WelroDex.frmSMSSend.GetComboText(target)
+    End Function
+
+    Friend Shared Function IntToString(ByVal value As Integer) As Object
+        Return Global.WelroDex.Xero.modXero.IntToString(value)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Function ParseDate(ByVal a As Object) As Date
+        Return Global.RosterPrinting2.RosterPrintHelper.ParseDate(a)
+    End Function
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetGridAllowColumnSort(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetGridAllowColumnSort(target, value)
+    End Sub
+
+    Friend Shared Sub SetGridAutoResizeColumns(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetGridAutoResizeColumns(target, value)
+    End Sub
+
+    Friend Shared Sub SetGridScrollBars(ByVal target As Object, ByVal value As ScrollBars)
+        Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetGridScrollBars(target, value)
+    End Sub
+
+    Friend Shared Sub SetGridSelectionMode(ByVal target As Object, ByVal value As DataGridViewSelectionMode)
+        Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetGridSelectionMode(target, value)
+    End Sub
+
+    Friend Shared Function ShowMessage(ByVal owner As IWin32Window, ByVal text As String, Optional ByVal Style As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal caption As Object = Nothing) As DialogResult
+        Return Global.MessageDialogs.MessageBoxCompat.ShowMessage(owner, text, Style, caption)
+    End Function
+
+    Friend Shared Function SplitText(ByVal text As Object, ByVal separators As Object) As Object
+        Return Global.WelroDex.Xero.modXero.SplitText(text, separators)
+    End Function
+
+    Friend Shared Function GetCollectNok(ByVal target As Object) As Boolean
+        Return DirectCast(target, Staff_OnBoarding.OnBoardingConfig).Collect_NOK
+    End Function
+
+    Friend Shared Function GetColumnComboList(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid.columnInfo).ComboList
+    End Function
+
+    Friend Shared Function GetContactAddress(ByVal target As Object) As Object
+        Return DirectCast(target, Staff_OnBoarding.OnBoardingConfig.OnBoardingContactInfo).ContactAddress
+    End Function
+
+    Friend Shared Function GetContactMobile(ByVal target As Object) As Object
+        Return DirectCast(target, Staff_OnBoarding.OnBoardingConfig.OnBoardingContactInfo).ContactMobile
+    End Function
+
+    Friend Shared Function GetContactPhoneNumber(ByVal target As Object) As Object
+        Return DirectCast(target, Staff_OnBoarding.OnBoardingConfig.OnBoardingContactInfo).ContactPhoneNumber
+    End Function
+
+    Friend Shared Function GetContactRelationship(ByVal target As Object) As Object
+        Return DirectCast(target, Staff_OnBoarding.OnBoardingConfig.OnBoardingContactInfo).ContactRelationship
+    End Function
+
+    Friend Shared Function GetControlBackColor(ByVal target As Object) As Color
+        Return DirectCast(target, Control).BackColor
+    End Function
+
+    Friend Shared Function GetConvertedDataGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).ConvertedDataGrid
+    End Function
+
+    Friend Shared Function GetFileToImportBrowseButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).btnFileToImportBrowse
+    End Function
+
+    Friend Shared Function GetFileToImportLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).FileToImportLabel
+    End Function
+
+    Friend Shared Function GetMyobPassword(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).MyMYOBPassword
+    End Function
+
+    Friend Shared Function GetPayrollCodeRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).PayrollCodeRadio
+    End Function
+
+    Friend Shared Function GetRegisterLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).lblRegister
+    End Function
+
+    Friend Shared Function GetSelBlueCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).chkSelBlue
+    End Function
+
+    Friend Shared Function GetSelGreenCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).chkSelGreen
+    End Function
+
+    Friend Shared Function GetSpaceDelimitationRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).SpaceDelimitationRadio
+    End Function
+
+    Friend Shared Function GetStaffMobileNumber(ByVal target As Object) As Object
+        Return DirectCast(target, Staff_OnBoarding.OnBoardingStaffInfo).MobileNumber
+    End Function
+
+    Friend Shared Function GetStaffPinCode(ByVal target As Object) As Object
+        Return DirectCast(target, Staff_OnBoarding.OnBoardingStaffInfo).PinCode
+    End Function
+
+    Friend Shared Function GetTabDelimitationRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).rdoTabDelimitation
+    End Function
+
+    Friend Shared Function GetUpdateLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmImportStaff_API).UpdateLabel
+    End Function
+
+    Friend Shared Function IsControlVisible(ByVal target As Object) As Boolean
+        Return DirectCast(target, Control).Visible
+    End Function
+
+    Friend Shared Sub SetProgressValue(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ProgressBar).Value = value
+    End Sub
+
+    Friend Shared Sub SetStaffOnBoardingStatus(ByVal target As Object, ByVal value As Staff_OnBoarding.OnBoardingStaffInfo.eOnboardingStatus)
+        DirectCast(target, Staff_OnBoarding.OnBoardingStaffInfo).OnBoardingStatus = value
+    End Sub
+
+    Friend Shared Function GetColumnHeaderText(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid.columnInfo).HeaderText
+    End Function
+
+    Friend Shared Sub SetCellValue(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctGrid.cellInfo).Value = value
+    End Sub
+
+    Friend Shared Function GetCellValue(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid.cellInfo).Value
+    End Function
 End Class
 End Namespace

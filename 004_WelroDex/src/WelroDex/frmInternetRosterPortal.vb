@@ -243,7 +243,7 @@ Public Class frmInternetRosterPortal
         wasPublished = publishRoster.Published()
         ' Must run before SetPublishedRoster, because the snapshot compared here is the one that
         ' call replaces. The keys of the result become the staff to notify.
-        Dim differences As SortedList(Of String, String) = Global.Roster.Comparison.RosterComparison.GetRosterDifferences(RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(publishRoster.RosterStartDate, modRosterPublishing.GetPublishedRosterSnapShot(Cloud.Session.modSession.Username, publishRoster.RosterStartDate, True)), publishRoster, New List(Of String))
+        Dim differences As SortedList(Of String, String) = Global.RosterComparisons.RosterComparison.GetRosterDifferences(RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(publishRoster.RosterStartDate, modRosterPublishing.GetPublishedRosterSnapShot(Cloud.Session.modSession.Username, publishRoster.RosterStartDate, True)), publishRoster, New List(Of String))
         App.RosterHelpers.PublishRosterChanges(modRosterPublishing.GetPublishedRosterSnapShot(Cloud.Session.modSession.Username, publishRoster.RosterStartDate, True), newRoster, SelectedDepts)
         modRosterPublishing.SetPublishedRoster(Cloud.Session.modSession.Username, publishRoster, SelectedDepts)
 
@@ -359,7 +359,7 @@ Public Class frmInternetRosterPortal
             End If
 
             ' Compared before SetPublishedRoster replaces the snapshot this reads.
-            Dim differences As SortedList(Of String, String) = Global.Roster.Comparison.RosterComparison.GetRosterDifferences(RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(rosterCL.RosterStartDate, modRosterPublishing.GetPublishedRosterSnapShot(Cloud.Session.modSession.Username, rosterCL.RosterStartDate, True)), rosterCL, New List(Of String))
+            Dim differences As SortedList(Of String, String) = Global.RosterComparisons.RosterComparison.GetRosterDifferences(RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(rosterCL.RosterStartDate, modRosterPublishing.GetPublishedRosterSnapShot(Cloud.Session.modSession.Username, rosterCL.RosterStartDate, True)), rosterCL, New List(Of String))
 
             'Republishes modified roster
             modRosterPublishing.SetPublishedRoster(Cloud.Session.modSession.Username, rosterCL, SelectedDepts)

@@ -129,7 +129,7 @@ Partial Public Class frmJobsByRole
 
                     'Main site
 
-                    SiteDialogs.Instance2.ReadAllOptions(Nothing, strServer & CStr(LookupItem(210402)), CStr(_comodFiles.Paths(strServer & CStr(LookupItem(210402)), strSiteUser)), strSiteUser, strInstallCode, False)
+                    StartupHelpers.StartupTasks.ConnectToSite(Nothing, strServer & CStr(LookupItem(210402)), CStr(_comodFiles.Paths(strServer & CStr(LookupItem(210402)), strSiteUser)), strSiteUser, strInstallCode, False)
 
                     If (My.Application.CommandLineArgs.Count > 0) Then
 
@@ -151,7 +151,7 @@ Partial Public Class frmJobsByRole
 
                     objSite = _comodFiles.Access.Sites(intSite)
 
-                    SiteDialogs.Instance2.ReadAllOptions(Nothing, objSite.Server & StringTable.GetMessageText(210402), _comodFiles.Paths(objSite.Server & StringTable.GetMessageText(210402), objSite.Username), objSite.Username, objSite.InstallCode, False)
+                    StartupHelpers.StartupTasks.ConnectToSite(Nothing, objSite.Server & StringTable.GetMessageText(210402), _comodFiles.Paths(objSite.Server & StringTable.GetMessageText(210402), objSite.Username), objSite.Username, objSite.InstallCode, False)
 
                     App.RosterHelpers.CurrentUsername = objSite.Username
                     App.RosterHelpers.DefaultSiteName = objSite.Name
@@ -246,7 +246,7 @@ Partial Public Class frmJobsByRole
 
         objGrid = Nothing
 
-        SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+        StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
 
         'Store this here
 

@@ -52,5 +52,61 @@ Partial Public Class frmJobsByRole
     Dim _allowancesByKey As SortedList(Of String, clSiteSettings.clAllowances)
     Dim departments As SortedList(Of String, clDepartments)
     Dim _globalSettingsByKey As SortedList(Of String, clGlobalSettings)
+
+    Friend Shared Function LookupItem(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub ClearStringList(ByVal list As Object)
+        Global.WelroDex.frmMultiSiteTimeSheets.ClearStringList(list)
+    End Sub
+
+    Friend Shared Function ContainsText(ByVal text As Object, ByVal search As Object) As Boolean
+        Return Global.WelroDex.clsSiteFiles.ContainsText(text, search)
+    End Function
+
+    Friend Shared Function ConvertStaffForPrinting(ByVal staffList As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertStaffForPrinting(staffList)
+    End Function
+
+    Friend Shared Function GetColumnIndex(ByVal column As Object) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.GetColumnIndex(column)
+    End Function
+
+    Friend Shared Function GetNow() As Date
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetNow()
+    End Function
+
+    Friend Shared Function IsDateValue(ByVal value As Object) As Boolean
+        Return Global.WelroDex.clsSiteFiles.IsDateValue(value)
+    End Function
+
+    Friend Shared Function IsSiteAvailable(ByVal access As Object, ByVal site As Object) As Boolean
+        Return Global.CompilerShims.RosterHelpers.IsSiteAvailable(access, site)
+    End Function
+
+    Friend Shared Sub RunStartupTask()
+        Global.Availability.Dialogs.AvailabilityForm.RunStartupTask()
+    End Sub
+
+    Friend Shared Function GetDatePickerValue(ByVal target As Object) As Date
+        Return DirectCast(target, DateTimePicker).Value
+    End Function
+
+    Friend Shared Function GetMinute(ByVal target As Object) As Integer
+        Return DirectCast(target, clTime).Minute
+    End Function
+
+    Friend Shared Function GetMinutesRostered(ByVal target As Object) As Integer
+        Return DirectCast(target, clRoster.clRow).TotalMinutesRostered
+    End Function
+
+    Friend Shared Function GetRowIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, RowCol).Index
+    End Function
+
+    Friend Shared Function IsSystemEngineer(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).IsSystemEngineer
+    End Function
 End Class
 End Namespace

@@ -20,7 +20,7 @@ Partial Public Class frmLeave
         ' Leave is counted only when it starts on or after now and ends within 100 years from now.
         day = Now
         lastDay = day.AddYears(100)
-        PayGroup = _comodFiles.Groups.GetByDate(day)
+        PayGroup = _comodFiles.Groups.GetPayGroupAt(day)
         AllowedRoles.Clear()
 
         For n = 0 To PayGroup.Roles.Count - 1

@@ -13,7 +13,10 @@ Partial Public Class frmLeave
     Dim _leaveLines As New List(Of String)
     Dim RowCount As Integer = -1
 
+    ' Repeats the PrintDoc field of frmLeave.vb (line 8), the WithEvents copy that is built.
+#If False Then
     Dim PrintDoc As New Printing.PrintDocument()
+#End If
     Dim bmpGrid As Bitmap = Nothing
 
 	Public Sub New()

@@ -177,5 +177,60 @@ Partial Public Class frmLeave
 
     End Sub
 
+    Friend Shared Function LookupObjectByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub InvalidateControl(ByVal control As Object)
+        Global.Availability.Dialogs.AvailabilityForm.InvalidateControl(control)
+    End Sub
+
+    Friend Shared Sub SetCheckBoxChecked(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetCheckBoxChecked(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Function GetBookedLeaveCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkBookedLeave
+    End Function
+
+    Friend Shared Function GetBtnBlockSportalDates(ByVal target As Object) As Object
+        Return DirectCast(target, frmLeave).btnBlockSportalDates
+    End Function
+
+    Friend Shared Function GetButApprove(ByVal target As Object) As Object
+        Return DirectCast(target, frmLeave).butApprove
+    End Function
+
+    Friend Shared Function GetCheckBoxChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
+
+    Friend Shared Function GetChkIncludeUnavailability(ByVal target As Object) As Object
+        Return DirectCast(target, frmLeave).chkIncludeUnavailability
+    End Function
+
+    Friend Shared Function GetCloseButton(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).butClose
+    End Function
+
+    Friend Shared Function GetShowClockCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, ClockOnRoleReport).chkShowClock
+    End Function
+
+    Friend Shared Sub SetStaffCode(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmLeaveSpecific).StaffCode = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Function GetStaffCode(ByVal target As Object) As Object
+        Return DirectCast(target, clsLeaveDate).getStaffCode
+    End Function
 End Class
 End Namespace

@@ -35,5 +35,9 @@ Partial Public Class frmLeaveRequestEnquiry
     Friend WithEvents chkskipexisting As System.Windows.Forms.CheckBox
 
     Private _staff As clStaff
+
+    Friend Shared Function LookupTextById(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

@@ -2,7 +2,10 @@ Namespace WelroDex
 Partial Public Class frmLeaveSpecific
     Inherits System.Windows.Forms.Form
 
+    ' Repeats StaffCode of frmLeaveSpecific.vb (line 16), the copy that is built.
+#If False Then
     Public Property StaffCode As String
+#End If
 
     Private SelectedStaffCode As String
 

@@ -5,7 +5,10 @@ Namespace WelroDex
 Partial Public Class frmLeaveSpecific
     Inherits System.Windows.Forms.Form
 
+    ' Repeats PortalLeaveRequestId of frmLeaveSpecific.vb (line 56), the copy that is built.
+#If False Then
     Public Property PortalLeaveRequestId As String
+#End If
 
     Private Sub SaveLeaveInfo(ByVal sender As Object, ByVal e As EventArgs)
         ' Both branches save. The overlay is only shown while a capture is in progress.

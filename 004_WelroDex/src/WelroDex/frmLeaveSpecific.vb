@@ -62,5 +62,48 @@ Partial Public Class frmLeaveSpecific
         End Set
     End Property
 
+    Friend Shared Function GetLookupValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function FindAccrualIndex(ByVal a As Object, ByVal b As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindAccrualIndex(a, b)
+    End Function
+
+    Friend Shared Function GetBlackColor() As Color
+        Return Global.RosterPrinting2.RosterPrintHelper.GetBlackColor()
+    End Function
+
+    Friend Shared Function GetGroupAtDate(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return Global.WelroDex.clsSiteFiles.GetGroupAtDate(groups, PeriodStartDate)
+    End Function
+
+    Friend Shared Function GetTransparentColor() As Color
+        Return Global.WelroDex.frmLorvoNoConfig.GetTransparentColor()
+    End Function
+
+    Friend Shared Function GetDailyHoursLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmLeaveSpecific).DailyHoursLabel
+    End Function
+
+    Friend Shared Function GetLeavePanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmLeaveSpecific).LeavePanel
+    End Function
+
+    Friend Shared Function ReadTotalMinutes(ByVal target As Object) As Integer
+        Return DirectCast(target, clLeaveReq).TotalMinutes
+    End Function
+
+    Friend Shared Sub SetCellStyleName(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, C1.Win.C1FlexGrid.CellStyle).Name = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetForceRoleSelect(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, RosterStrip).ForceRoleSelect = value
+    End Sub
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
 End Class
 End Namespace

@@ -53,7 +53,7 @@ Partial Class frmLorvoNoConfig
             End If
         Next
 
-        Using waiting As New DesignerHelpers.ExternalProvider.WaitingOverlay(Me)
+        Using waiting As New AppSettings.ControlHelpers.WaitingOverlay(Me)
             LoadStaffGrids()
         End Using
 

@@ -524,5 +524,12 @@ Partial Public Class frmLorvoNoConfig
         Return DirectCast(form, frmLorvoNoConfig).btnSaveMatches
     End Function
 
+    Friend Shared Function GetCheckBoxChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
+
+    Friend Shared Function GetHideMatchedCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmLorvoNoConfig).chkHideMatched
+    End Function
 End Class
 End Namespace

@@ -368,5 +368,48 @@ Partial Public Class frmManualRoster
     End Sub
 
 
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetGridCell(ByVal grid As Object, ByVal row As Integer, ByVal col As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGridCell(grid, row, col)
+    End Function
+
+    Friend Shared Function GetGridStyles(ByVal grid As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetGridStyles(grid)
+    End Function
+
+    Friend Shared Function GetRosterStartDate(ByVal rosterItem As Object) As Date
+        Return Global.CompilerShims.RosterHelpers.GetRosterStartDate(rosterItem)
+    End Function
+
+    Friend Shared Sub SetGridCell(ByVal grid As Object, ByVal row As Integer, ByVal col As Object, ByVal value As Object)
+        Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.SetGridCell(grid, row, col, value)
+    End Sub
+
+    Friend Shared Sub SetRowColVisible(ByVal rowCol As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetRowColVisible(rowCol, visible)
+    End Sub
+
+    Friend Shared Sub SetRowCount(ByVal rows As Object, ByVal count As Integer)
+        Global.Availability.Dialogs.AvailabilityForm.SetRowCount(rows, count)
+    End Sub
+
+    Friend Shared Function GetGridCol(ByVal target As Object) As Integer
+        Return DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).Col
+    End Function
+
+    Friend Shared Function GetGridCols(ByVal target As Object) As Object
+        Return DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).Cols
+    End Function
+
+    Friend Shared Function GetKeyData(ByVal target As Object) As Keys
+        Return DirectCast(target, KeyEventArgs).KeyData
+    End Function
+
+    Friend Shared Function GetGridRows(ByVal grid As Object) As Object
+        Return Global.WelroDex.clsGenericAccrImport.GetGridRows(grid)
+    End Function
 End Class
 End Namespace

@@ -226,7 +226,7 @@ Partial Public Class frmManualRoster
 
         SiteNames.Clear()
 
-        SiteDialogs.Instance2.ShowNoMainSite(Nothing, True, False)
+        StartupHelpers.StartupTasks.ShowNoMainSite(Nothing, True, False)
 
         ' The current site is added first, from the live settings, so the loop below skips it and
         ' never switches to it.

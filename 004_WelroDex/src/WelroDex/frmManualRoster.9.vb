@@ -152,14 +152,14 @@ Partial Public Class frmManualRoster
         ' checked.
         If SiteName = modSession.Username Then
             If SiteName = _comodFiles.AppCredentials.Username AndAlso My.Application.CommandLineArgs.Count = 0 Then
-                SiteDialogs.Instance2.ShowNoMainSite(frm, False, True)
+                StartupHelpers.StartupTasks.ShowNoMainSite(frm, False, True)
                 App.RosterHelpers.LoadSite(frm, False, New clAccess.Site(), modSession.OrigUsername, True)
             Else
                 App.RosterHelpers.LoadSite(frm, True, New clAccess.Site(), SiteName, True)
             End If
         ElseIf SiteName = _comodFiles.AppCredentials.Username Then
             If My.Application.CommandLineArgs.Count = 0 Then
-                SiteDialogs.Instance2.ShowNoMainSite(frm, False, True)
+                StartupHelpers.StartupTasks.ShowNoMainSite(frm, False, True)
                 App.RosterHelpers.LoadSite(frm, True, New clAccess.Site(), modSession.OrigUsername, True)
             Else
                 App.RosterHelpers.LoadSite(frm, True, New clAccess.Site(), SiteName, True)

@@ -52,9 +52,12 @@ Partial Public Class frmManualRoster
   Friend WithEvents _r1MenuItem As System.Windows.Forms.ToolStripMenuItem
   Friend WithEvents _insertSplitMenuItem As System.Windows.Forms.ToolStripMenuItem
   Friend WithEvents _deleteSplitMenuItem As System.Windows.Forms.ToolStripMenuItem
+  ' Repeats Label1, cmbSites and Label2 of frmManualRoster.3.vb (lines 21-23) under other names; the designer copies are built.
+#If False Then
   Friend WithEvents _label1 As System.Windows.Forms.Label
   Friend WithEvents _sitesCombo As ucChkcombo
   Friend WithEvents _label2 As System.Windows.Forms.Label
+#End If
     Friend WithEvents cmbDepts As ucChkcombo
 
   Private ConvertedRoster As ObsaTo.Core.Roster

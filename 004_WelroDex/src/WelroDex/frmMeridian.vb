@@ -136,7 +136,7 @@ Public Class frmMeridian
 
             ' A description is required only for the Meridian format; other formats may leave it
             ' blank.
-            If PayrollFormat = enmPayrollFormat.Meridian Then
+            If PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN Then
 
                 If grd.Item(1, GridRow).Value = "" Then
 
@@ -156,7 +156,7 @@ Public Class frmMeridian
 
             End If
 
-            If PayrollFormat = enmPayrollFormat.Meridian Then
+            If PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN Then
 
                 'an earlier row of the same type must not already cover this description
                 For PrevRow As Integer = 0 To GridRow - 1

@@ -531,5 +531,9 @@ Partial Class frmMultiSiteTimeSheets
     Friend Shared Function GetSubmittedCount(list As Object) As Integer
         Return DirectCast(list, List(Of clSubmitted)).Count
     End Function
+
+    Friend Shared Function GetDayTotalMinutes(ByVal target As Object) As Integer
+        Return DirectCast(target, clSubmitted.clDay).TotalMinutes
+    End Function
 End Class
 End Namespace

@@ -97,7 +97,7 @@ Public Class frmMultipleDropdownList
             End If
 
             If Me.ComboBox1.SelectedItem = Access.MainSiteName Then
-                SiteDialogs.Instance2.LoadRoster(Nothing, svr & "\rosters", Paths(svr & "\rosters", ste), ste, sty, False)
+                StartupHelpers.StartupTasks.ConnectToSite(Nothing, svr & "\rosters", Paths(svr & "\rosters", ste), ste, sty, False)
                 RosterHelpers.CurrentUsername = ste
                 RosterHelpers.DefaultSiteName = Access.MainSiteName
 
@@ -122,7 +122,7 @@ Public Class frmMultipleDropdownList
                     stc = Access.Sites(m)
                 End If
 
-                SiteDialogs.Instance2.LoadRoster(Nothing, stc.Server & "\rosters", Paths(stc.Server & "\rosters", stc.Username), stc.Username, stc.InstallCode, False)
+                StartupHelpers.StartupTasks.ConnectToSite(Nothing, stc.Server & "\rosters", Paths(stc.Server & "\rosters", stc.Username), stc.Username, stc.InstallCode, False)
                 RosterHelpers.CurrentUsername = stc.Username
                 RosterHelpers.DefaultSiteName = stc.Name
 
@@ -135,7 +135,7 @@ Public Class frmMultipleDropdownList
             End If
 
         Else
-            SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+            StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
             RosterHelpers.CurrentUsername = Cloud.Session.modSession.OrigUsername
             RosterHelpers.DefaultSiteName = Access.MainSiteName
             GarviDex = Clone(Of clGarviDexSettings)(thisSiteSettings)

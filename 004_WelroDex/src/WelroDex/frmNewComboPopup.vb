@@ -58,5 +58,104 @@ Partial Public Class frmNewComboPopup
     Private _filterActive As Boolean
 #End Region
 
+    Friend Shared Function LookupItemByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetControlCollection(ByVal control As Object) As Object
+        Return Global.WelroDex.frmMultiSiteTimeSheets.GetControlCollection(control)
+    End Function
+
+    Friend Shared Function GetWaitCursor() As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetWaitCursor()
+    End Function
+
+    Friend Shared Function GetWhiteColor() As Color
+        Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
+    End Function
+
+    Friend Shared Sub HideControl(ByVal control As Object)
+        Global.App.RosterHelpers.HideControl(control)
+    End Sub
+
+    Friend Shared Sub RemoveCheckedChangedHandler(ByVal checkBox As Object, ByVal handler As Object)
+        Global.Availability.Dialogs.AvailabilityForm.RemoveCheckedChangedHandler(checkBox, handler)
+    End Sub
+
+    Friend Shared Sub SetButtonBackColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetButtonBackColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlCursor(ByVal control As Object, ByVal cursor As Object)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlCursor(control, cursor)
+    End Sub
+
+    Friend Shared Sub SetControlForeColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetControlForeColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Function ToUpperText(ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.ToUpperText(text)
+    End Function
+
+    Friend Shared Function GetCheckBoxes(ByVal target As Object) As Boolean
+        Return DirectCast(target, NewCombo).CheckBoxes
+    End Function
+
+    Friend Shared Function GetControlLocation(ByVal target As Object) As Point
+        Return DirectCast(target, Control).Location
+    End Function
+
+    Friend Shared Function GetControlMargin(ByVal target As Object) As Padding
+        Return DirectCast(target, Control).Margin
+    End Function
+
+    Friend Shared Function GetControlText(ByVal target As Object) As Object
+        Return DirectCast(target, Control).Text
+    End Function
+
+    Friend Shared Function GetDelegateMethod(ByVal target As Object) As Object
+        Return DirectCast(target, [Delegate]).Method
+    End Function
+
+    Friend Shared Function GetDelegateTarget(ByVal target As Object) As Object
+        Return DirectCast(target, [Delegate]).Target
+    End Function
+
+    Friend Shared Function GetDialogResult(ByVal target As Object) As DialogResult
+        Return DirectCast(target, Form).DialogResult
+    End Function
+
+    Friend Shared Function GetListPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewComboPopup).fpnlList
+    End Function
+
+    Friend Shared Function IsControlVisible(ByVal target As Object) As Boolean
+        Return DirectCast(target, Control).Visible
+    End Function
+
+    Friend Shared Sub SetControlTag(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Control).Tag = DirectCast(value, Object)
+    End Sub
+
+    Friend Shared Sub SetDialogResult(ByVal target As Object, ByVal value As DialogResult)
+        DirectCast(target, Form).DialogResult = value
+    End Sub
+
+    Friend Shared Function GetFilterTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewComboPopup).nlTxtFilter
+    End Function
+
+    Friend Shared Function GetStringLength(ByVal target As Object) As Integer
+        Return Global.WelroDex.MYOB.modMYOBAPI.GetStringLength(target)
+    End Function
+
+    Friend Shared Function IsChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
 End Class
 End Namespace

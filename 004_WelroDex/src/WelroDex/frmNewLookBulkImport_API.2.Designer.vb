@@ -38,7 +38,7 @@ Partial Class frmNewLookBulkImport_API
         Me.nckSelectDeselectUpdate = New NewCheckBox()
         Me.nckSelectDeselectCreate = New NewCheckBox()
         Me.nckSelectDeselectAll = New NewCheckBox()
-        Me.nssMain = New NewLookControls.MainSplitContainer()
+        Me.nssMain = New ClientControls.ButtonListPanel()
         Me.nlvInvalid = New NewListView()
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader()
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader()
@@ -133,23 +133,23 @@ Partial Class frmNewLookBulkImport_API
         '
         'Label4
         '
-        Me._Label4.Location = New System.Drawing.Point(100, 100)
-        Me._Label4.Visible = False
+        Me.Label4.Location = New System.Drawing.Point(100, 100)
+        Me.Label4.Visible = False
         '
         'Label3
         '
-        Me._Label3.Location = New System.Drawing.Point(100, 100)
-        Me._Label3.Visible = False
+        Me.Label3.Location = New System.Drawing.Point(100, 100)
+        Me.Label3.Visible = False
         '
         'Label2
         '
-        Me._Label2.Location = New System.Drawing.Point(100, 100)
-        Me._Label2.Visible = False
+        Me.Label2.Location = New System.Drawing.Point(100, 100)
+        Me.Label2.Visible = False
         '
         'Label1
         '
-        Me._Label1.Location = New System.Drawing.Point(100, 100)
-        Me._Label1.Visible = False
+        Me.Label1.Location = New System.Drawing.Point(100, 100)
+        Me.Label1.Visible = False
         '
         'btnCancel
         '
@@ -643,10 +643,10 @@ Partial Class frmNewLookBulkImport_API
         Me.Controls.SetChildIndex(Me.lvwStaff, 0)
         Me.Controls.SetChildIndex(Me.btnOK, 0)
         Me.Controls.SetChildIndex(Me.btnCancel, 0)
-        Me.Controls.SetChildIndex(Me._Label1, 0)
-        Me.Controls.SetChildIndex(Me._Label2, 0)
-        Me.Controls.SetChildIndex(Me._Label3, 0)
-        Me.Controls.SetChildIndex(Me._Label4, 0)
+        Me.Controls.SetChildIndex(Me.Label1, 0)
+        Me.Controls.SetChildIndex(Me.Label2, 0)
+        Me.Controls.SetChildIndex(Me.Label3, 0)
+        Me.Controls.SetChildIndex(Me.Label4, 0)
         Me.Controls.SetChildIndex(Me.lblCreate, 0)
         Me.Controls.SetChildIndex(Me.lblUpdate, 0)
         Me.Controls.SetChildIndex(Me.lblDelete, 0)

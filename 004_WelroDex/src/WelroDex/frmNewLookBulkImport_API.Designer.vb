@@ -49,7 +49,7 @@ Partial Class frmNewLookBulkImport_API
     Friend WithEvents nckSelectDeselectUpdate As WelroDex.NewCheckBox
     Friend WithEvents nckSelectDeselectCreate As WelroDex.NewCheckBox
     Friend WithEvents nckSelectDeselectAll As WelroDex.NewCheckBox
-    Friend WithEvents nssMain As WelroDex.NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents nlvInvalid As WelroDex.NewListView
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader

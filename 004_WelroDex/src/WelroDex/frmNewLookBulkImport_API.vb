@@ -216,5 +216,53 @@ Partial Public Class frmNewLookBulkImport_API
     End Sub
 
 #End Region
+
+    Friend Shared Function GetIndexedValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub SetButtonInactiveTextColour(ByVal a As Object, ByVal value As Color)
+        Global.WelroDex.frmNewLookSettingsLeave.SetButtonInactiveTextColour(a, value)
+    End Sub
+
+    Friend Shared Sub SetButtonStyle(ByVal target As Object, ByVal value As NewButton.NewButtonStyle)
+        Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetButtonStyle(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarControlBoxImageColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarControlBoxImageColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarHighlightColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarHighlightColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarIcon(ByVal target As Object, ByVal value As Object)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarIcon(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarIconStyle(ByVal target As Object, ByVal value As NewTitleBar.ICON_STYLE)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarIconStyle(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarIconVisible(ByVal target As Object, ByVal value As NewTitleBar.ICON_VISIBLE)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarIconVisible(target, value)
+    End Sub
+
+    Friend Shared Sub SetHighlight(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewCheckBox).Highlight = value
+    End Sub
+
+    Friend Shared Sub SetListViewFontPaddingPoints(ByVal target As Object, ByVal value As Single)
+        DirectCast(target, NewListView).FontPaddingPoints = value
+    End Sub
+
+    Friend Shared Sub SetListViewHideHeaders(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewListView).HideHeaders = value
+    End Sub
+
+    Friend Shared Sub SetListViewRoundedBase(ByVal target As Object, ByVal value As NewListView.RoundedBaseOptions)
+        DirectCast(target, NewListView).RoundedBase = value
+    End Sub
 End Class
 End Namespace

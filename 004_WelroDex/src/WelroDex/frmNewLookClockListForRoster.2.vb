@@ -26,8 +26,8 @@ Partial Public Class frmNewLookClockListForRoster
         ' The clocked-out list reuses the clocked-in font, so its own style is ignored and both
         ' lists always match.
         Me.nlvClockedOut.Font = Me.nlvClockedIn.Font
-        Me.nlvClockedIn.UseLast2CharsImageIndex = True
-        Me.nlvClockedOut.UseLast2CharsImageIndex = True
+        Me.nlvClockedIn.UseLast2CharsOfSubItemAsImageIndex = True
+        Me.nlvClockedOut.UseLast2CharsOfSubItemAsImageIndex = True
 
     End Sub
 

@@ -17,7 +17,7 @@ Imports AppSettings
 Imports ClockSync
 Imports ClockPromptHelpers
 Imports RosterRules2
-Imports Roster.Comparison
+Imports RosterComparisons
 
 Namespace WelroDex
 Partial Public Class frmNewLookClockListForRoster

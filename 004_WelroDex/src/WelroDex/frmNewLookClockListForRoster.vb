@@ -40,5 +40,36 @@ Partial Public Class frmNewLookClockListForRoster
 
 #End Region
 
+    Friend Shared Function GetObjectById(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ConvertStaffForPrinting(ByVal staffList As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertStaffForPrinting(staffList)
+    End Function
+
+    Friend Shared Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Shared Sub SetComboCheckBoxes(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmLorvoNoConfig.SetComboCheckBoxes(target, value)
+    End Sub
+
+    Friend Shared Function GetClockedOutListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookClockListForRoster).nlvClockedOut
+    End Function
+
+    Friend Shared Function GetHeaderPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookClockListForRoster).nlpHeader
+    End Function
+
+    Friend Shared Sub SetListFontPaddingPoints(ByVal target As Object, ByVal value As Single)
+        DirectCast(target, NewListView).FontPaddingPoints = value
+    End Sub
+
+    Friend Shared Function GetZoomButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookClockListForRoster).nlBtnZoom
+    End Function
 End Class
 End Namespace

@@ -148,7 +148,7 @@ Partial Public Class frmNewLookEmailSend
                     End If
 
                     If DeptFilter Then
-                        IncludeRowAndStaff = IncludeRowAndStaff AndAlso Global.Roster.Comparison.RosterComparison.HasCommonItems(allowedDepts, StaffDepts)
+                        IncludeRowAndStaff = IncludeRowAndStaff AndAlso Global.RosterComparisons.RosterComparison.HasCommonItems(allowedDepts, StaffDepts)
                     End If
 
                     If PayGroupFilter Then

@@ -144,7 +144,7 @@ Partial Class frmNewLookEmailSend
         'NewTitleBar1
         '
         Me.NewTitleBar1.BackColor = System.Drawing.Color.White
-        Me.NewTitleBar1.ControlBoxHoverBackground = System.Drawing.Color.FromArgb(CType(CType(63, Byte), Integer), CType(CType(63, Byte), Integer), CType(CType(65, Byte), Integer))
+        Me.NewTitleBar1.ButtonHoverBackground = System.Drawing.Color.FromArgb(CType(CType(63, Byte), Integer), CType(CType(63, Byte), Integer), CType(CType(65, Byte), Integer))
         Me.NewTitleBar1.ControlBoxImageColor = System.Drawing.Color.DarkGray
         Me.NewTitleBar1.Dock = System.Windows.Forms.DockStyle.Top
         Me.NewTitleBar1.HighlightColor = System.Drawing.Color.DarkGray
@@ -255,7 +255,7 @@ Partial Class frmNewLookEmailSend
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.nltxtMessage.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.nltxtMessage.EditMaskText = Nothing
+        Me.nltxtMessage.EditMaskActual = Nothing
         Me.nltxtMessage.Font = New System.Drawing.Font("Arial", 9.749999!, System.Drawing.FontStyle.Bold)
         Me.nltxtMessage.HintText = ""
         Me.nltxtMessage.Location = New System.Drawing.Point(12, 40)
@@ -495,7 +495,7 @@ Partial Class frmNewLookEmailSend
         'nltxtFromEmail
         '
         Me.nltxtFromEmail.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.nltxtFromEmail.EditMaskText = Nothing
+        Me.nltxtFromEmail.EditMaskActual = Nothing
         Me.nltxtFromEmail.Font = New System.Drawing.Font("Arial", 9.749999!, System.Drawing.FontStyle.Bold)
         Me.nltxtFromEmail.HintText = ""
         Me.nltxtFromEmail.Location = New System.Drawing.Point(14, 36)

@@ -67,5 +67,25 @@ Partial Public Class frmNewLookEmailSend
     ''' Shared, so every instance of this form reads and writes the same single reference.
     ''' </summary>
     Friend Shared Current As frmNewLookEmailSend
+
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetAdvancedPublishingCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookEmailSend).chkShowAdvancedPublishing
+    End Function
+
+    Friend Shared Function GetDepartmentsCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookEmailSend).cboDepartments
+    End Function
+
+    Friend Shared Function GetLoggedInUserIndex2(ByVal target As Object) As Integer
+        Return DirectCast(target, clAccess).LoggedInUserIndex
+    End Function
+
+    Friend Shared Function GetMainGrid2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookEmailSend).grdMain
+    End Function
 End Class
 End Namespace

@@ -326,5 +326,72 @@ Partial Public Class frmNewLookImportAccruals
         Return DirectCast(target, frmNewLookImportAccruals).cboDataFormat
     End Function
 
+    Friend Shared Function GetComboItems(ByVal target As Object) As Object
+        Return Global.WelroDex.frmLorvoNoConfig.GetComboItems(target)
+    End Function
+
+    Friend Shared Function GetCurrentTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Sub ClearComboItems2(ByVal target As Object)
+        Global.WelroDex.frmSMSSend.ClearComboItems(target)
+    End Sub
+
+    Friend Shared Function CompareStrings15(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function ConvertToString2(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.ConvertToString(a)
+    End Function
+
+    Friend Shared Function GetBtnDefineImportFormat2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportAccruals).btnDefineImportFormat
+    End Function
+
+    Friend Shared Function GetComboItemCount2(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetComboItemCount(target)
+    End Function
+
+    Friend Shared Function GetDataColumns(ByVal target As Object) As Object
+        Return DirectCast(target, DataTable).Columns
+    End Function
+
+    Friend Shared Function GetFileDetailsGroup(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportAccruals).nlgrpFileDetails
+    End Function
+
+    Friend Shared Function GetFileMappingCount2(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clsGenericAccrImport.clsFileMapping)).Count
+    End Function
+
+    Friend Shared Function GetNlcboFormat(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportAccruals).nlcboFormat
+    End Function
+
+    Friend Shared Function GetNssMain(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportAccruals).nssMain
+    End Function
+
+    Friend Shared Function GetUsrColumns(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid).usrColumns
+    End Function
+
+    Friend Shared Sub SetComboDataSource(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, NewCombo).DataSource = DirectCast(value, Object)
+    End Sub
+
+    Friend Shared Sub SetControlVisible15(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetSelectedIndex(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, NewCombo).SelectedIndex = value
+    End Sub
+
+    Friend Shared Sub SetValueMember(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, ListControl).ValueMember = DirectCast(value, String)
+    End Sub
 End Class
 End Namespace

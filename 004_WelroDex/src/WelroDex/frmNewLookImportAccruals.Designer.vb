@@ -43,7 +43,7 @@ Partial Class frmNewLookImportAccruals
         Me.UctGridConvertedData.Dock = System.Windows.Forms.DockStyle.None
         Me.UctGridConvertedData.Location = New System.Drawing.Point(100, 100)
         Me.UctGridConvertedData.Size = New System.Drawing.Size(0, 0)
-        Me.UctGridConvertedData.usrAdvancedText = StringTable.StringTable.GetMessageText(331154)
+        Me.UctGridConvertedData.usrAdvanced = StringTable.StringTable.GetMessageText(331154)
         '
         'pnlWizardOne
         '
@@ -196,7 +196,7 @@ Partial Class frmNewLookImportAccruals
         '
         Me.nssMain.SetAllowWrap(False)
         Me.nssMain.BackColor = System.Drawing.Color.White
-        Me.nssMain.ButtonSpacing = 3
+        Me.nssMain.SetGapSize(3)
         Me.nssMain.SetButtonWidthValue(130)
         Me.nssMain.Font = New System.Drawing.Font(StringTable.StringTable.GetMessageText(213860), 9.749999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.nssMain.SetSearchText(Nothing)
@@ -206,7 +206,7 @@ Partial Class frmNewLookImportAccruals
         Me.nssMain.MaximumSize = New System.Drawing.Size(3840, 40)
         Me.nssMain.MinimumSize = New System.Drawing.Size(375, 40)
         Me.nssMain.Name = StringTable.StringTable.GetMessageText(856720)
-        Me.nssMain.NormalFontSize = 9.749999!
+        Me.nssMain.SetFontSize(9.749999!)
         Me.nssMain.SetButtonWidth(130)
         Me.nssMain.SelectedIndex = 0
         Me.nssMain.Size = New System.Drawing.Size(981, 40)
@@ -331,14 +331,14 @@ Partial Class frmNewLookImportAccruals
         Me.nlGridConverted.Name = StringTable.StringTable.GetMessageText(870388)
         Me.nlGridConverted.Size = New System.Drawing.Size(949, 442)
         Me.nlGridConverted.TabIndex = 6
-        Me.nlGridConverted.usrAdvancedText = ""
+        Me.nlGridConverted.usrAdvanced = ""
         Me.nlGridConverted.usrAllowColumnSort = False
         Me.nlGridConverted.usrAllowMultiSelect = False
         Me.nlGridConverted.usrAllowRowDrag = False
         Me.nlGridConverted.usrColHeaderHeight = 35
         Me.nlGridConverted.usrColWidthIsPercentage = True
         Me.nlGridConverted.usrFrozenColumnCount = 0
-        Me.nlGridConverted.usrIncludeCommas = False
+        Me.nlGridConverted.usrIncludeCommasInNumericValues = False
         Me.nlGridConverted.usrRowHeaderWidth = 20
         Me.nlGridConverted.usrRowHeight = 35
         Me.nlGridConverted.usrScrollBars = System.Windows.Forms.ScrollBars.Both

@@ -7,7 +7,7 @@ Partial Public Class frmNewLookImportAccruals
     ''' Holds components whose lifetime is tied to this form; Dispose releases them together.
     ''' </summary>
     Private _components As System.ComponentModel.IContainer
-    Friend WithEvents nssMain As WelroDex.NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents nlgrpFileDetails As System.Windows.Forms.GroupBox
     Friend WithEvents nlProgress As WelroDex.NewProgressBar
     Friend WithEvents nlchkShowImportRowsOnly As WelroDex.NewCheckBox

@@ -12,8 +12,8 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
         Dim QBPostString As String
         Dim QBClassXml As String
         Dim QBCustomerXml As String
-        Dim qbclass As clDB_Reckon_Hosted.QbxmlSession
-        Dim qbcustomer As clDB_Reckon_Hosted.QbxmlSession
+        Dim qbclass As clDB_Reckon_Hosted.QBXML
+        Dim qbcustomer As clDB_Reckon_Hosted.QBXML
         Dim extLength As Integer
         Dim Float As Boolean
         Dim iCount As Integer
@@ -65,8 +65,8 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
 
         QBClassXml = ""
         QBCustomerXml = ""
-        qbclass = New clDB_Reckon_Hosted.QbxmlSession
-        qbcustomer = New clDB_Reckon_Hosted.QbxmlSession
+        qbclass = New clDB_Reckon_Hosted.QBXML
+        qbcustomer = New clDB_Reckon_Hosted.QBXML
 
         ' Float picks the configured extended length over 13. Department length applies when
         ' IncludeRoles is set, and role length otherwise.
@@ -90,7 +90,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                 ' Each query is sent only when its setting allows it. A skipped query leaves its
                 ' session as the empty one made at 73 or 74.
                 If ReckonApiBridge.SendPayrollRequest(Me, AppSettings.PayrollFormat, ReckonApiBridge.BuildHeaderValue(ReckonApiBridge.MessagePart.ClassQuery, StringTable.StringTable.GetMessageText(166844)), QBClassXml, sErrMsg, ReckonApiBridge.SyncMode.Query, Nothing) Then
-                    qbclass = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QbxmlSession)(QBClassXml)
+                    qbclass = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QBXML)(QBClassXml)
                 Else
                     ' On a failed request the sub exits before sorting, leaving the grid empty.
                     ShowMessageBox(Me, sErrMsg, GetLocalisedString(165838))
@@ -100,7 +100,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
 
             If ResolveCredentialPromptSetting() Then
                 If ReckonApiBridge.SendPayrollRequest(Me, AppSettings.PayrollFormat, ReckonApiBridge.BuildHeaderValue(ReckonApiBridge.MessagePart.CustomerQuery, CStr(GetLocalisedString(166844))), QBCustomerXml, sErrMsg, ReckonApiBridge.SyncMode.Query, Nothing) Then
-                    qbcustomer = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QbxmlSession)(QBCustomerXml)
+                    qbcustomer = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QBXML)(QBCustomerXml)
                 Else
                     ShowMessageBox(Me, sErrMsg, GetLocalisedString(165838))
                     Exit Sub

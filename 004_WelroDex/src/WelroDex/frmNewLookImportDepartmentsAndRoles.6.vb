@@ -292,5 +292,44 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
         CType(target, NewButton).Style = value
     End Sub
 
+    Friend Shared Sub CloseForm(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function GetDepartmentCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetDepartmentCount(a)
+    End Function
+
+    Friend Shared Function GetSubstring(ByVal text As Object, ByVal startIndex As Integer, ByVal length As Integer) As Object
+        Return Global.WelroDex.Xero.modXero.GetSubstring(text, startIndex, length)
+    End Function
+
+    Friend Shared Sub SetTitleBarText(ByVal target As Object, ByVal value As Object)
+        Global.PayrollPrinting.PrintOptionsForm.SetTitleBarText(target, value)
+    End Sub
+
+    Friend Shared Function GetAllowanceCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clSiteSettings.clAllowance)).Count
+    End Function
+
+    Friend Shared Function GetClassQueryRs(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.QBXMLMsgsRs).ClassQueryRs
+    End Function
+
+    Friend Shared Function GetCustomerQueryRs(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.QBXMLMsgsRs).CustomerQueryRs
+    End Function
+
+    Friend Shared Function GetCustomerRetCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clDB_Reckon_Hosted.CustomerRet)).Count
+    End Function
+
+    Friend Shared Function GetQbxmlMsgsRs(ByVal target As Object) As Object
+        Return DirectCast(target, clDB_Reckon_Hosted.QBXML).QBXMLMsgsRs
+    End Function
+
+    Friend Shared Function GetStringLength(ByVal target As Object) As Integer
+        Return DirectCast(target, String).Length
+    End Function
 End Class
 End Namespace

@@ -129,14 +129,14 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
         'NewTitleBar1
         '
         Me.NewTitleBar1.BackColor = System.Drawing.Color.White
-        Me.NewTitleBar1.ButtonHoverBackColour = System.Drawing.Color.FromArgb(CType(CType(63, Byte), Integer), CType(CType(63, Byte), Integer), CType(CType(65, Byte), Integer))
+        Me.NewTitleBar1.ButtonHoverBackground = System.Drawing.Color.FromArgb(CType(CType(63, Byte), Integer), CType(CType(63, Byte), Integer), CType(CType(65, Byte), Integer))
         Me.NewTitleBar1.ControlBoxImageColor = System.Drawing.Color.DarkGray
         Me.NewTitleBar1.Dock = System.Windows.Forms.DockStyle.Top
         Me.NewTitleBar1.HighlightColor = System.Drawing.Color.DarkGray
         Me.NewTitleBar1.HighlightOnClick = True
         Me.NewTitleBar1.Icon = CType(resources.GetObject("NewTitleBar1.Icon"), System.Drawing.Image)
-        Me.NewTitleBar1.ShowIcon = WelroDex.NewTitleBar.ICON_STYLE.FarLeft
-        Me.NewTitleBar1.IconState = WelroDex.NewTitleBar.ICON_VISIBLE.No
+        Me.NewTitleBar1.IconStyle = WelroDex.NewTitleBar.ICON_STYLE.FarLeft
+        Me.NewTitleBar1.IconVisible = WelroDex.NewTitleBar.ICON_VISIBLE.No
         Me.NewTitleBar1.Location = New System.Drawing.Point(3, 3)
         Me.NewTitleBar1.Name = "NewTitleBar1"
         Me.NewTitleBar1.Resizable = False
@@ -144,7 +144,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
         Me.NewTitleBar1.Size = New System.Drawing.Size(794, 96)
         Me.NewTitleBar1.TabIndex = 72
         Me.NewTitleBar1.Text = StringResources2.StringTable.GetMessageText(871472)
-        Me.NewTitleBar1.TitleStyle = WelroDex.NewTitleBar.TEXT_STYLE.LeftCorner
+        Me.NewTitleBar1.TextStyle = WelroDex.NewTitleBar.TEXT_STYLE.LeftCorner
         Me.NewTitleBar1.TitleVisible = True
         '
         'frmNewLookImportDepartmentsAndRoles

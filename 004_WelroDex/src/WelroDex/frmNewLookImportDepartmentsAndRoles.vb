@@ -94,7 +94,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
 
         ' Using disposes the overlay when the import returns or throws. A payroll format with no
         ' case imports nothing.
-        Using waiting As New DesignerHelpers.ExternalProvider.WaitingOverlay(Me)
+        Using waiting As New AppSettings.ControlHelpers.WaitingOverlay(Me)
 
             Select Case AppSettings.PayrollFormat
 

@@ -227,7 +227,7 @@ Public Class frmNewLookImportOptAllow
         Dim pw As String
         Dim pod_un As String
         Dim pod_pw As String
-        Dim m As clGlobalSettings.clMYOB.clMYOBAdvanced
+        Dim m As clGlobalSettings.MyobSettings.clMYOBAdvanced
 
         Dim URLS As Collections.Generic.List(Of String)
         Dim Names As Collections.Generic.List(Of RosterData.RosterLoader.PhoneRecord)
@@ -243,7 +243,7 @@ Public Class frmNewLookImportOptAllow
 
         uctGridImport.usrRows.Clear()
 
-        m = New clGlobalSettings.clMYOB.clMYOBAdvanced
+        m = New clGlobalSettings.MyobSettings.clMYOBAdvanced
 
         If DialogLauncher.PayrollDatabaseFactory.TryResolveMyobCompany(Me, _comodFiles.GlobalSettings.MYOB, CurrentUser, EmailAddress, "", False, True, m) = False Then
             Exit Sub

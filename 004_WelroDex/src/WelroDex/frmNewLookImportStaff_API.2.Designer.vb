@@ -5,7 +5,7 @@ Partial Class frmNewLookImportStaff_API
     Protected WithEvents nTitle As NewTitleBar
     Protected WithEvents nbtNext As NewButton
     Protected WithEvents nbtCancel As NewButton
-    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Protected WithEvents nlpnlMain As System.Windows.Forms.Panel
     Protected WithEvents nlbtFile As NewButton
     Protected WithEvents nllblDateFormat As NewLabel

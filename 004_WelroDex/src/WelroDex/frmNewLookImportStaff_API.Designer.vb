@@ -73,7 +73,7 @@ Partial Class frmNewLookImportStaff_API
         Me.pnlWizardThree.SuspendLayout()
         CType(Me.nudPayGroupMappings, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Panel1.SuspendLayout()
-        Me._Panel2.SuspendLayout()
+        Me.Panel2.SuspendLayout()
         CType(Me.nudStartDateColumnMappings, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudGenderColumnMappings, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudEmailMappings, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -332,8 +332,8 @@ Partial Class frmNewLookImportStaff_API
         '
         '_lblRegister
         '
-        Me._lblRegister.Location = New System.Drawing.Point(100, 100)
-        Me._lblRegister.Visible = False
+        Me.lblRegister.Location = New System.Drawing.Point(100, 100)
+        Me.lblRegister.Visible = False
         '
         'lblMatchEmployeeBy
         '
@@ -358,8 +358,8 @@ Partial Class frmNewLookImportStaff_API
         '
         '_lblUpdate
         '
-        Me._lblUpdate.Location = New System.Drawing.Point(100, 100)
-        Me._lblUpdate.Visible = False
+        Me.lblUpdate.Location = New System.Drawing.Point(100, 100)
+        Me.lblUpdate.Visible = False
         '
         'UctGridConvertedData
         '
@@ -370,9 +370,9 @@ Partial Class frmNewLookImportStaff_API
         '
         '_Panel2
         '
-        Me._Panel2.Location = New System.Drawing.Point(100, 100)
-        Me._Panel2.Size = New System.Drawing.Size(0, 0)
-        Me._Panel2.Visible = False
+        Me.Panel2.Location = New System.Drawing.Point(100, 100)
+        Me.Panel2.Size = New System.Drawing.Size(0, 0)
+        Me.Panel2.Visible = False
         '
         'chkSelGreen
         '
@@ -1238,8 +1238,8 @@ Partial Class frmNewLookImportStaff_API
         CType(Me.nudPayGroupMappings, System.ComponentModel.ISupportInitialize).EndInit()
         Me.Panel1.ResumeLayout(False)
         Me.Panel1.PerformLayout()
-        Me._Panel2.ResumeLayout(False)
-        Me._Panel2.PerformLayout()
+        Me.Panel2.ResumeLayout(False)
+        Me.Panel2.PerformLayout()
         CType(Me.nudStartDateColumnMappings, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudGenderColumnMappings, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudEmailMappings, System.ComponentModel.ISupportInitialize).EndInit()

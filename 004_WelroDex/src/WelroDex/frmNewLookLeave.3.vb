@@ -145,7 +145,7 @@ Partial Public Class frmNewLookLeave
         Dim CCount As Int32 = cboDepartments.CheckedItems.Count - 1
         For i = 0 To CCount
 
-            Dim ItemTop As Int32 = cmbDeptFilter.Items.Count - 1
+            Dim ItemTop As Int32 = cmbDeptFilter._Items.Count - 1
             For y = 0 To ItemTop
                 ' Matches by item value, and only the first match is checked.
                 If (cmbDeptFilter._Items(y)) = cboDepartments.CheckedItems(i) Then

@@ -19,7 +19,7 @@ Partial Public Class frmNewLookLeave
     Private _components As System.ComponentModel.IContainer
 
     Friend WithEvents nbtDone As WelroDex.NewButton
-    Friend WithEvents nssMain As WelroDex.NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents nlpPending As System.Windows.Forms.Panel
     Friend WithEvents ngrRequests As WelroDex.NewFlexGrid
     Friend WithEvents nlpHistory As System.Windows.Forms.Panel

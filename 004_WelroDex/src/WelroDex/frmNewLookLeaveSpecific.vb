@@ -12,6 +12,22 @@ Public Class frmNewLookLeaveSpecific
 #Region "Form Functions and Sub Routines"
 
 
+    ''' <summary>
+    ''' The base form builds its own controls and loads the leave dates; the new-look controls are then
+    ''' laid over them and swapped in by Initialise.
+    ''' </summary>
+    Public Sub New(ByVal StartDate As Date,
+                   ByVal EndDate As Date,
+                   Optional ParentForm As Form = Nothing,
+                   Optional ByVal RequestId As String = "",
+                   Optional ByVal StaffCode As String = "",
+                   Optional ByVal PartDayRequest As String = "N",
+                   Optional ByVal RestrictTemplateToProvidedLeaveDates As Boolean = False)
+        MyBase.New(StartDate, EndDate, ParentForm, RequestId, StaffCode, PartDayRequest, RestrictTemplateToProvidedLeaveDates)
+        InitializeComponent()
+        Initialise()
+    End Sub
+
     Public Sub Initialise()
 
         ' Each base-form control, hidden in the designer, is paired with its new-look counterpart

@@ -150,9 +150,9 @@ Partial Public Class frmNewLookMain
         strSiteName = App.RosterHelpers.DefaultSiteName
         strSessionUser = Cloud.Session.modSession.Username
         GetSessionHost()
-        strServer = _comodFiles.Loc.Server
-        strUsername = _comodFiles.Loc.Username
-        strInstallCode = _comodFiles.Loc.InstallCode
+        strServer = _comodFiles.AppCredentials.Server
+        strUsername = _comodFiles.AppCredentials.Username
+        strInstallCode = _comodFiles.AppCredentials.InstallCode
 
         ' If any command-line arguments are present, at least five are expected. Indices 0, 3 and
         ' 4 give the server, username and install code.
@@ -166,7 +166,7 @@ Partial Public Class frmNewLookMain
         If strSiteName <> _comodFiles.Access.MainSiteName Then
             ' Only the first successful check is given this form as owner. After that,
             ' blnReadSettings passes Nothing.
-            If StartupHelpers.StartupTasks.CheckSiteFile(If(blnReadSettings, Nothing, Me), ConcatStrings(strServer, GetResourceByIndex(210402)), GetRosterPathValue(_comodFiles.Paths, strServer & StringTable.StringTable.GetMessageText(210402), strUsername), strUsername, strInstallCode, False) Then
+            If StartupHelpers.StartupTasks.ConnectToSite(If(blnReadSettings, Nothing, Me), ConcatStrings(strServer, GetResourceByIndex(210402)), GetRosterPathValue(_comodFiles.Paths, strServer & StringTable.StringTable.GetMessageText(210402), strUsername), strUsername, strInstallCode, False) Then
                 blnReadSettings = True
                 If _comodSerialise.ReadGarviDexSettings(True, Nothing, _comodFiles.GarviDex, False, Cloud.Session.modSession.enumStatus.OK, False) Then
                     ' Payroll bureau locations have their settings read, but no roster is added.
@@ -184,7 +184,7 @@ Partial Public Class frmNewLookMain
 
                 objSite = _comodFiles.Access.Sites(intSiteIndex)
 
-                If StartupHelpers.StartupTasks.CheckSiteFile(If(blnReadSettings, Nothing, Me), ConcatStrings(objSite.Server, GetResourceByIndex(210402)), GetRosterPathValue(_comodFiles.Paths, ConcatStrings(objSite.Server, StringTable.StringTable.GetMessageText(210402)), objSite.Username), objSite.Username, objSite.InstallCode, False) Then
+                If StartupHelpers.StartupTasks.ConnectToSite(If(blnReadSettings, Nothing, Me), ConcatStrings(objSite.Server, GetResourceByIndex(210402)), GetRosterPathValue(_comodFiles.Paths, ConcatStrings(objSite.Server, StringTable.StringTable.GetMessageText(210402)), objSite.Username), objSite.Username, objSite.InstallCode, False) Then
                     blnReadSettings = True
                     If _comodSerialise.ReadGarviDexSettings(True, Nothing, _comodFiles.GarviDex, False, Cloud.Session.modSession.enumStatus.OK, False) Then
                         If Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then

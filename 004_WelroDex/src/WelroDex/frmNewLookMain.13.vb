@@ -42,13 +42,13 @@ Partial Public Class frmNewLookMain
 
             ElseIf pstrUsername = AppCredentials.Username AndAlso My.Application.CommandLineArgs.Count = 0 Then
 
-                SiteDialogs.Instance2.ShowNoMainSite(Me, False, True)
+                StartupHelpers.StartupTasks.ShowNoMainSite(Me, False, True)
                 App.RosterHelpers.LoadSite(Me, False, New clAccess.Site, Cloud.Session.modSession.Username, True)
 
             Else
 
                 If pstrUsername = AppCredentials.Username Then
-                    SiteDialogs.Instance2.ShowNoMainSite(Me, False, False)
+                    StartupHelpers.StartupTasks.ShowNoMainSite(Me, False, False)
                 End If
 
                 ' back to the main site

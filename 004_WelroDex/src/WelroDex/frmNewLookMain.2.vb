@@ -374,7 +374,7 @@ Partial Public Class frmNewLookMain
         Me.CustomTitleBar1.Dock = System.Windows.Forms.DockStyle.Top
         Me.CustomTitleBar1.HighlightColor = System.Drawing.Color.FromArgb(CType(CType(1, Byte), Integer), CType(CType(122, Byte), Integer), CType(CType(204, Byte), Integer))
         Me.CustomTitleBar1.HighlightOnClick = True
-        Me.CustomTitleBar1.Image = CType(resources.GetObject("CustomTitleBar1.Image"), System.Drawing.Image)
+        Me.CustomTitleBar1.Icon = CType(resources.GetObject("CustomTitleBar1.Image"), System.Drawing.Image)
         Me.CustomTitleBar1.IconStyle = WelroDex.NewTitleBar.ICON_STYLE.FarLeft
         Me.CustomTitleBar1.IconVisible = WelroDex.NewTitleBar.ICON_VISIBLE.No
         Me.CustomTitleBar1.Location = New System.Drawing.Point(3, 3)

@@ -415,7 +415,7 @@ Partial Public Class frmNewLookMain
                 End If
 
             Case "MenuSettingsUsersAndSites"
-                LoadUsersAndSitesFor(Me)
+                _comodMain.LoadUsersAndSites(Me)
 
             Case "MenuSettingsReloadSites"
                 LoadSitesAndPayrollSettings()

@@ -282,7 +282,7 @@ Partial Public Class frmNewLookMain
                 fSalesSettings.ShowDialog(Me)
 
             Case CStr(GetResourceByIndex(882698))
-                LoadUsersAndSitesFor(Me)
+                _comodMain.LoadUsersAndSites(Me)
 
             Case StringTable.StringTable.GetMessageText(882424)
                 LoadSitesAndPayrollSettings()

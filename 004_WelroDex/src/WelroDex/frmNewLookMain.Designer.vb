@@ -19,6 +19,6 @@ Partial Public Class frmNewLookMain
     Friend WithEvents nnoNotify As NewNotifyIcon
     Friend WithEvents nnoOptions As NewNotifyIcon
     Friend WithEvents nfIconMesageCentre As NewNotifyIcon
-    Friend WithEvents ttMain As System.Windows.Forms.ToolTip
+    Friend WithEvents toolTips As System.Windows.Forms.ToolTip
 End Class
 End Namespace

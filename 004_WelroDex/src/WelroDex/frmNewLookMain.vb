@@ -75,5 +75,276 @@ Partial Public Class frmNewLookMain
 	''' </summary>
 	Friend Shared Instance As frmNewLookMain
 
+    Friend Shared Function getGlobalResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetResourceByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function ConvertStaffForPrinting(ByVal staffList As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertStaffForPrinting(staffList)
+    End Function
+
+    Friend Shared Function GetApplication() As Object
+        Return Global.App.RosterHelpers.GetApplication()
+    End Function
+
+    Friend Shared Function GetControls(ByVal control As Object) As Object
+        Return Global.WelroDex.Xero.modXero.GetControls(control)
+    End Function
+
+    Friend Shared Function GetExecutablePath() As Object
+        Return Global.WelroDex.frmMultiSiteTimeSheets.GetExecutablePath()
+    End Function
+
+    Friend Shared Function GetReadOnlyCount(ByVal collection As Object) As Integer
+        Return Global.WelroDex.frmMultiSiteTimeSheets.GetReadOnlyCount(collection)
+    End Function
+
+    Friend Shared Sub SetComboForceRounded(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmLorvoNoConfig.SetComboForceRounded(target, value)
+    End Sub
+
+    Friend Shared Sub SetComboInvertBorder(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmLorvoNoConfig.SetComboInvertBorder(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlBackColour(ByVal target As Object, ByVal value As Color)
+        Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetControlBackColour(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetDock(ByVal control As Object, ByVal value As DockStyle)
+        Global.WelroDex.frmImportAccruals.SetDock(control, value)
+    End Sub
+
+    Friend Shared Function ShowMessage(ByVal owner As IWin32Window, ByVal text As String, Optional ByVal Style As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal caption As Object = Nothing) As DialogResult
+        Return Global.MessageDialogs.MessageBoxCompat.ShowMessage(owner, text, Style, caption)
+    End Function
+
+    Friend Shared Sub WriteText(ByVal writer As Object, ByVal text As Object)
+        Global.WelroDex.Xero.modXero.WriteText(writer, text)
+    End Sub
+
+    Friend Shared Sub CloseForm2(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function GetAaaModeCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).AaaModeCheckBox
+    End Function
+
+    Friend Shared Function GetAlertDetailCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clsAlertDetail)).Count
+    End Function
+
+    Friend Shared Function GetDarkModeCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).DarkModeCheckBox
+    End Function
+
+    Friend Shared Function GetDashboardButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).DashboardButton
+    End Function
+
+    Friend Shared Function GetDepartmentCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clGarviDexSettings.clDepartment)).Count
+    End Function
+
+    Friend Shared Function GetItems(ByVal target As Object) As Object
+        Return DirectCast(target, ComboBox).Items
+    End Function
+
+    Friend Shared Function GetLeaveTemplateList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).mfrmNewLookLeaveTemplateList
+    End Function
+
+    Friend Shared Function GetLoggedInAsLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).nlbLoggedInAs
+    End Function
+
+    Friend Shared Function GetLoggedInUserIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, clAccess).LoggedInUserIndex
+    End Function
+
+    Friend Shared Function GetLogoutLink(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).LogoutLink
+    End Function
+
+    Friend Shared Function GetMainPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).MainPanel
+    End Function
+
+    Friend Shared Function GetMyMyobEmail(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).MyMYOBEmail
+    End Function
+
+    Friend Shared Function GetMyMyobPassword(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).MyMYOBPassword
+    End Function
+
+    Friend Shared Function GetNotifyIcon(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).NotifyIcon
+    End Function
+
+    Friend Shared Function GetOptionsCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).OptionsCombo
+    End Function
+
+    Friend Shared Function GetPassword(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).Password
+    End Function
+
+    Friend Shared Function GetPayrollButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).PayrollButton
+    End Function
+
+    Friend Shared Function GetPayrollButton2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).PayrollButton
+    End Function
+
+    Friend Shared Function GetPremierConnectType(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).PremierConnectType
+    End Function
+
+    Friend Shared Function GetRebrandPicture(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).RebrandPicture
+    End Function
+
+    Friend Shared Function GetReportsButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).nlbReports
+    End Function
+
+    Friend Shared Function GetRight(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Right
+    End Function
+
+    Friend Shared Function GetRosterList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).RosterListForm
+    End Function
+
+    Friend Shared Function GetRostersButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).RostersButton
+    End Function
+
+    Friend Shared Function GetRotationList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).RotationListForm
+    End Function
+
+    Friend Shared Function GetSelectedIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, NewCombo).SelectedIndex
+    End Function
+
+    Friend Shared Function GetSiteCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).SiteCombo
+    End Function
+
+    Friend Shared Function GetSiteCount2(ByVal sites As Object) As Integer
+        Return Global.App.RosterHelpers.GetSiteCount(sites)
+    End Function
+
+    Friend Shared Function GetSiteListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clAccess.Site)).Count
+    End Function
+
+    Friend Shared Function GetStaffButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).StaffButton
+    End Function
+
+    Friend Shared Function GetStringCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of String)).Count
+    End Function
+
+    Friend Shared Function GetTimesheetList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).TimesheetListForm
+    End Function
+
+    Friend Shared Function GetTimesheetsButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).TimesheetsButton
+    End Function
+
+    Friend Shared Function GetTitleLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).TitleLabel
+    End Function
+
+    Friend Shared Function GetUserName(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).UserName
+    End Function
+
+    Friend Shared Sub SetCancel(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, System.ComponentModel.CancelEventArgs).Cancel = value
+    End Sub
+
+    Friend Shared Sub SetChecked(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, CheckBox).Checked = value
+    End Sub
+
+    Friend Shared Sub SetClockTimesButton2(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).ClockTimesButton = DirectCast(value, NewLineButton)
+    End Sub
+
+    Friend Shared Sub SetComboCheckBoxes(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewCombo).CheckBoxes = value
+    End Sub
+
+    Friend Shared Sub SetComboForceAtLeastOneCheck(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewCombo).ForceAtLeastOneCheck = value
+    End Sub
+
+    Friend Shared Sub SetComboText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, NewCombo).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetControlBoxImageColor(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewTitleBar).ControlBoxImageColor = value
+    End Sub
+
+    Friend Shared Sub SetCursor(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Control).Cursor = DirectCast(value, Cursor)
+    End Sub
+
+    Friend Shared Sub SetLinkColour(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, LinkLabel).LinkColor = value
+    End Sub
+
+    Friend Shared Sub SetMenuTag(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Windows.Forms.Menu).Tag = DirectCast(value, Object)
+    End Sub
+
+    Friend Shared Sub SetPayrollButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).PayrollButton = DirectCast(value, NewLineButton)
+    End Sub
+
+    Friend Shared Sub SetSelectedIndex(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, NewCombo).SelectedIndex = value
+    End Sub
+
+    Friend Shared Sub SetUseWaitCursor(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Control).UseWaitCursor = value
+    End Sub
+
+    Friend Shared Sub SetVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Control).Visible = value
+    End Sub
+
+    Friend Shared Function ContainsText(ByVal text As Object, ByVal search As Object) As Boolean
+        Return Global.WelroDex.clsSiteFiles.ContainsText(text, search)
+    End Function
 End Class
 End Namespace

@@ -45,7 +45,7 @@ Partial Public Class frmNewLookMessageCentre
         Dim response As DialogResult
         Dim sitem As Integer
         If lvwNotes.SelectedIndices.Count <> 0 Then
-            Select Case tbcMessageType.SelectedIndex
+            Select Case nssMain.SelectedIndex
                 Case 4, 3
                     If _attachmentFolder = "" Then
                         Exit Sub
@@ -101,7 +101,7 @@ Partial Public Class frmNewLookMessageCentre
         _selectedNoteIndex = -1
         _attachmentFolder = ""
 
-        Select Case tbcMessageType.SelectedIndex
+        Select Case nssMain.SelectedIndex
             Case 3, 4
                 ShowSportalNote()
                 Exit Sub
@@ -117,7 +117,7 @@ Partial Public Class frmNewLookMessageCentre
                 ' Departments take precedence, and the staff list is only read when a note has no
                 ' departments. Duplicate entries are added once.
                 If .Items(mitem).Departments.Count > 0 Then
-                    rbtnselectdept.Checked = True
+                    rdNoteToDepartment.Checked = True
                     For d = 0 To .Items(mitem).Departments.Count - 1
                         If stext <> "" Then
                             stext = stext & StringTable.StringTable.GetMessageText(4824)
@@ -129,7 +129,7 @@ Partial Public Class frmNewLookMessageCentre
                         End If
                     Next
                 Else
-                    rbtnselectstaff.Checked = True
+                    rdNoteToStaff.Checked = True
                     For i = 0 To .Items(mitem).StaffIds.Count - 1
                         If stext <> "" Then
                             stext = stext & StringTable.StringTable.GetMessageText(4824)
@@ -168,13 +168,13 @@ Partial Public Class frmNewLookMessageCentre
                 ' An unset date would fall below the picker's MinDate and throw. When a date is
                 ' unset, the picker keeps the previous note's value.
                 If .Items(mitem).ToDate <> Nothing Then
-                    Me.dpNotesToDate.Value = .Items(mitem).ToDate
+                    Me.dtClockNoteEnd.Value = .Items(mitem).ToDate
                 End If
                 If .Items(mitem).FromDate <> Nothing Then
-                    Me.dpNotesFromDate.Value = .Items(mitem).FromDate
+                    Me.dtClockNoteStart.Value = .Items(mitem).FromDate
                 End If
 
-                Me.chkrequireconfirm.Checked = .Items(mitem).RequireConfirm
+                Me.chkReqEmpConfirm.Checked = .Items(mitem).RequireConfirm
             End With
 
             ShowNotes()
@@ -185,8 +185,8 @@ Partial Public Class frmNewLookMessageCentre
         txtclocknote.Visible = False
         Me.txtNotes.Visible = True
         txtNotes.ReadOnly = True
-        Me.dpNotesToDate.Enabled = False
-        Me.dpNotesFromDate.Enabled = False
+        Me.dtClockNoteEnd.Enabled = False
+        Me.dtClockNoteStart.Enabled = False
         Me.LoadNotesDeptOrStaff()
     End Sub
 
@@ -196,8 +196,8 @@ Partial Public Class frmNewLookMessageCentre
     Public Sub EditNotes()
         txtclocknote.Visible = True
         txtNotes.Visible = False
-        Me.dpNotesToDate.Enabled = True
-        Me.dpNotesFromDate.Enabled = True
+        Me.dtClockNoteEnd.Enabled = True
+        Me.dtClockNoteStart.Enabled = True
     End Sub
 
     Private Sub ReloadNotesOnChange(sender As Object, e As EventArgs)

@@ -57,10 +57,10 @@ Partial Public Class frmNewLookMessageCentre
         _emailAddresses.Clear()
         _excludedNoteTypes.Clear()
 
-        If Me.lvNotes.SelectedItems.Count > 0 Then 'show selected clocking note infomation
+        If Me.lvwNotes.SelectedItems.Count > 0 Then 'show selected clocking note infomation
             ' Only the first selected item is used. Its Tag holds the note's DataRow.
-            SportalNoteid = Me.lvNotes.SelectedIndices(0)
-            NewNote = Me.lvNotes.Items(SportalNoteid).Tag
+            SportalNoteid = Me.lvwNotes.SelectedIndices(0)
+            NewNote = Me.lvwNotes.Items(SportalNoteid).Tag
 
             Me.txtPortalNoteTitle.Text = NewNote.Item("Notes_Title")
             Me.txtNotes.Text = _sqlUtils.ConvertHtmlToText(NewNote.Item("Notes_Body"))

@@ -45,9 +45,9 @@ Partial Public Class frmNewLookMessageCentre
         txtclocknote.Location = txtNotes.Location
         txtclocknote.Visible = False
         If modSportal.SiteUsingPortal(modSession.Username) Then GetSportalAdminId()
-        pnlStaff.Location = chkReqEmpConfirm.Location
+        nlchkSendTomobiles.Location = chkReqEmpConfirm.Location
         ' The staff panel shows only when GetMobileAppUsers returned at least one entry.
-        pnlStaff.Visible = (_departmentList.Count > 0)
+        nlchkSendTomobiles.Visible = (_departmentList.Count > 0)
         InitialiseMessageCentre()
     End Sub
 
@@ -84,7 +84,7 @@ Partial Public Class frmNewLookMessageCentre
         End With
 
         If _comodFiles.Depts.Use Then
-            cmb = cmbDepartments
+            cmb = cboDepartments
             cmb.Items.Clear()
             cmb.CheckBoxes = True
             lst = New List(Of String)

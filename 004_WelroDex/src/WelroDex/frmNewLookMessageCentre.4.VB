@@ -160,13 +160,13 @@ Partial Public Class frmNewLookMessageCentre
             For X As Integer = 1 To .Rows.Count - 1
                 .Rows(X).Visible = True
                 Code = CStr(.Item(X, "Code"))
-                If CType(GetViewSelector(Me), NewLookControls.MainSplitContainer).SelectedIndex <> 0 Then
+                If CType(GetViewSelector(Me), ClientControls.ButtonListPanel).SelectedIndex <> 0 Then
                     Visible = False
                 Else
                     Visible = Not String.IsNullOrEmpty(CStr(E.DBValue(.Item(X, "Group"))))
                 End If
-                Visible = Visible Or (CType(GetViewSelector(Me), NewLookControls.MainSplitContainer).SelectedIndex = 1 AndAlso Not String.IsNullOrEmpty(CStr(E.DBValue(.Item(X, "Mobile")))))
-                Visible = Visible Or CType(GetViewSelector(Me), NewLookControls.MainSplitContainer).SelectedIndex = 2
+                Visible = Visible Or (CType(GetViewSelector(Me), ClientControls.ButtonListPanel).SelectedIndex = 1 AndAlso Not String.IsNullOrEmpty(CStr(E.DBValue(.Item(X, "Mobile")))))
+                Visible = Visible Or CType(GetViewSelector(Me), ClientControls.ButtonListPanel).SelectedIndex = 2
                 If _comodFiles.Depts.Use Then
                     Visible = Visible And Roster.Comparison.RosterComparison.HasCommonItems(Departments, RosterRules2.StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, Code))
                 End If

@@ -69,31 +69,31 @@ Partial Public Class frmNewLookMessageCentre
         Dim iiEmail As Integer
         Dim i As Row
 
-        If cboSendDispatch.SelectedIndex = 0 Then
+        If nssMain.SelectedIndex = 0 Then
             If nltxtFromEmail.Text = "" OrElse Not IsValidEmailAddress(nltxtFromEmail.Text, True) Then
                 MessageBoxCompat.ShowMessage(Me, "Please enter a valid From email address", MsgBoxStyle.OkOnly, Nothing)
                 nltxtFromEmail.Select()
                 Exit Sub
             End If
-            If nltxtSubject.Text = "" Then
+            If nltxtEmailSubject.Text = "" Then
                 MessageBoxCompat.ShowMessage(Me, "Please enter a subject", MsgBoxStyle.OkOnly, Nothing)
-                nltxtSubject.Select()
+                nltxtEmailSubject.Select()
                 Exit Sub
             End If
         End If
 
         ' Options 0 and 1 need the main message text. Every other option uses the clock note text
         ' instead.
-        If cboSendDispatch.SelectedIndex = 0 OrElse cboSendDispatch.SelectedIndex = 1 Then
-            If Trim(nltxtMessage.Text) = "" Then
+        If nssMain.SelectedIndex = 0 OrElse nssMain.SelectedIndex = 1 Then
+            If Trim(MessageBodyTextBox.Text) = "" Then
                 MessageBoxCompat.ShowMessage(Me, "Please enter a message", MsgBoxStyle.OkOnly, Nothing)
-                nltxtMessage.Select()
+                MessageBodyTextBox.Select()
                 Exit Sub
             End If
         Else
-            If nltxtClockNote.Text.Trim() = "" Then
+            If txtclocknote.Text.Trim() = "" Then
                 MessageBoxCompat.ShowMessage(Me, "Please enter a message", MsgBoxStyle.OkOnly, Nothing)
-                nltxtClockNote.Select()
+                txtclocknote.Select()
                 Exit Sub
             End If
         End If
@@ -105,7 +105,7 @@ Partial Public Class frmNewLookMessageCentre
             Exit Sub
         End If
 
-        If cboSendDispatch.SelectedIndex = 1 Then
+        If nssMain.SelectedIndex = 1 Then
             If _batchStarted Then
                 lstEmails = New List(Of String)
                 For Each i In GridRowHelper.FindRowsWithColumnFlag(nlGrdStaff, "RowSelection", True)
@@ -150,11 +150,11 @@ Partial Public Class frmNewLookMessageCentre
             Sendemails()
         End If
 
-        If cboSendDispatch.SelectedIndex = 2 Then
+        If nssMain.SelectedIndex = 2 Then
             SaveClockNotes()
         End If
 
-        If cboSendDispatch.SelectedIndex = 4 Or cboSendDispatch.SelectedIndex = 3 Then
+        If nssMain.SelectedIndex = 4 Or nssMain.SelectedIndex = 3 Then
             SaveSportalNotes()
         End If
     End Sub

@@ -13,7 +13,7 @@ Partial Public Class frmNewLookMessageCentre
 
         ' A from-date later than the to-date is rejected, but equal dates pass, so a one-day note
         ' is allowed.
-        If txtFromdate.Value.Date > txttodate.Value.Date Then
+        If dtClockNoteStart.Value.Date > dtClockNoteEnd.Value.Date Then
             MessageBox.Show(Me, StringTable.StringTable.GetMessageText(888488), StringTable.StringTable.GetMessageText(888594), MessageBoxButtons.OK)
             Exit Sub
         End If
@@ -57,8 +57,8 @@ Partial Public Class frmNewLookMessageCentre
             note = New ObsaTo.Core.Note()
             ' The date is turned into text and parsed back with CDate under the current culture,
             ' so that format must produce text CDate can read, or this throws.
-            note.FromDate = CDate(Format(txtFromdate.Value.Date, StringTable.StringTable.GetMessageText(131112)))
-            note.ToDate = CDate(Format(txttodate.Value.Date, StringTable.StringTable.GetMessageText(131112)))
+            note.FromDate = CDate(Format(dtClockNoteStart.Value.Date, StringTable.StringTable.GetMessageText(131112)))
+            note.ToDate = CDate(Format(dtClockNoteEnd.Value.Date, StringTable.StringTable.GetMessageText(131112)))
 
             For i As Integer = 0 To staffs.Count - 1
                 note.StaffIds.Add(CLng(staffs(i)))
@@ -75,14 +75,14 @@ Partial Public Class frmNewLookMessageCentre
                 Next
             End If
 
-            note.RequireConfirm = chkRequireEmployeeConfirm.Checked
+            note.RequireConfirm = chkReqEmpConfirm.Checked
             _currentNotes.Items.Add(note)
         Else
             Dim existingNote As ObsaTo.Core.Note
 
             existingNote = _currentNotes.Items(_selectedNoteIndex)
-            existingNote.FromDate = CDate(Format(txtFromdate.Value.Date, StringTable.StringTable.GetMessageText(131112)))
-            existingNote.ToDate = CDate(Format(txttodate.Value.Date, StringTable.StringTable.GetMessageText(131112)))
+            existingNote.FromDate = CDate(Format(dtClockNoteStart.Value.Date, StringTable.StringTable.GetMessageText(131112)))
+            existingNote.ToDate = CDate(Format(dtClockNoteEnd.Value.Date, StringTable.StringTable.GetMessageText(131112)))
 
             ' The list is replaced rather than added to, so staff who were unselected drop off the
             ' edited note.
@@ -106,7 +106,7 @@ Partial Public Class frmNewLookMessageCentre
                 Next
             End If
 
-            existingNote.RequireConfirm = chkRequireEmployeeConfirm.Checked
+            existingNote.RequireConfirm = chkReqEmpConfirm.Checked
             existingNote = Nothing
         End If
 

@@ -39,7 +39,7 @@ Partial Public Class frmNewLookMessageCentre
         Dim rowDepartment As String
 
         ' Only the date parts are compared, so a start and end on the same day is accepted.
-        If dtClockNoteStart.Value.Date > dtpDate.Value.Date Then
+        If dtClockNoteStart.Value.Date > dtClockNoteEnd.Value.Date Then
             modMessageBox.Show(Me, StringTable.StringTable.GetMessageText(888488), StringTable.StringTable.GetMessageText(888594), MessageBoxButtons.OK)
             Return
         End If
@@ -56,8 +56,8 @@ Partial Public Class frmNewLookMessageCentre
         staffCodes = New List(Of String)
         selectedStaff = New List(Of String)
 
-        If rdoNoteToStaff.Checked Then
-            For Each row As C1.Win.C1FlexGrid.Row In GridRowHelper.FindRowsWithColumnFlag(C1FlexGrid1, StringTable.StringTable.GetMessageText(320574), True)
+        If rdNoteToStaff.Checked Then
+            For Each row As C1.Win.C1FlexGrid.Row In GridRowHelper.FindRowsWithColumnFlag(nlGrdStaff, StringTable.StringTable.GetMessageText(320574), True)
                 staffCode = CStr(row(StringTable.StringTable.GetMessageText(537026)))
                 rowDepartment = CStr(row(StringTable.StringTable.GetMessageText(101256)))
                 staffDepartments.Add(rowDepartment)
@@ -72,7 +72,7 @@ Partial Public Class frmNewLookMessageCentre
                 End If
             Next
         Else
-            For Each row As C1.Win.C1FlexGrid.Row In GridRowHelper.FindRowsWithColumnFlag(C1FlexGrid1, StringTable.StringTable.GetMessageText(320574), True)
+            For Each row As C1.Win.C1FlexGrid.Row In GridRowHelper.FindRowsWithColumnFlag(nlGrdStaff, StringTable.StringTable.GetMessageText(320574), True)
                 department = CStr(row(StringTable.StringTable.GetMessageText(44968)))
                 departments.Add(department)
                 ' A department missing from _departmentGroups, or with an empty group, adds no
@@ -102,12 +102,12 @@ Partial Public Class frmNewLookMessageCentre
         ' selected staff member in it.
         targets = staffDepartments
         section = StringTable.StringTable.GetMessageText(50742)
-        If rdoNoteToDepartment.Checked Then
+        If rdNoteToDepartment.Checked Then
             targets = departments
             section = StringTable.StringTable.GetMessageText(5324)
         End If
 
-        If cboSection.SelectedIndex = 4 Then
+        If nssMain.SelectedIndex = 4 Then
             noteType = StringTable.StringTable.GetMessageText(560466)
         Else
             noteType = StringTable.StringTable.GetMessageText(560518)
@@ -129,7 +129,7 @@ Partial Public Class frmNewLookMessageCentre
             insertbit = insertbit.Replace(StringTable.StringTable.GetMessageText(890028), _sqlUtils.Squote(section))
             insertbit = insertbit.Replace(StringTable.StringTable.GetMessageText(890052), _sqlUtils.Squote(GetUserName(_comodFiles.Access) & StringTable.StringTable.GetMessageText(33444) & _filterText))
             insertbit = insertbit.Replace(StringTable.StringTable.GetMessageText(890078), _sqlUtils.Squote(dtClockNoteStart.Value.ToString(StringTable.StringTable.GetMessageText(12760))))
-            insertbit = insertbit.Replace(StringTable.StringTable.GetMessageText(890110), _sqlUtils.Squote(dtpDate.Value.ToString(StringTable.StringTable.GetMessageText(12760))))
+            insertbit = insertbit.Replace(StringTable.StringTable.GetMessageText(890110), _sqlUtils.Squote(dtClockNoteEnd.Value.ToString(StringTable.StringTable.GetMessageText(12760))))
             insertbit = insertbit.Replace(StringTable.StringTable.GetMessageText(890138), _sqlUtils.Squote(title))
             insertbit = insertbit.Replace(StringTable.StringTable.GetMessageText(890166), _sqlUtils.Squote(note))
             sql = sql & StringTable.StringTable.GetMessageText(12150) & insertbit
@@ -137,7 +137,7 @@ Partial Public Class frmNewLookMessageCentre
 
         RunSportalSql(sql)
 
-        If chkSendToMobiles.Visible AndAlso chkSendToMobiles.Checked Then
+        If nlchkSendTomobiles.Visible AndAlso nlchkSendTomobiles.Checked Then
             recipients = New List(Of String)
             id = PushNotificationSender.RecipientScope.Department
             ' section must parse as a number, or CDbl throws after the SQL has already run. Any
@@ -154,7 +154,7 @@ Partial Public Class frmNewLookMessageCentre
             noteText = txtClockNote.Text
             ' The end date is moved one day on, so an end of the 10th is sent as midnight on the
             ' 11th and covers the whole last day.
-            PushNotificationSender.SaveNotificationUpdate(modSession.Username, CStr(GetUserName(_comodFiles.Access)), dtClockNoteStart.Value.Date, dtpDate.Value.Date.AddDays(1), title, noteText, id, recipients, PushNotifications.UpdateActions.Update, False)
+            PushNotificationSender.SaveNotificationUpdate(modSession.Username, CStr(GetUserName(_comodFiles.Access)), dtClockNoteStart.Value.Date, dtClockNoteEnd.Value.Date.AddDays(1), title, noteText, id, recipients, PushNotifications.UpdateActions.Update, False)
         End If
 
         MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(890188), MsgBoxStyle.OkOnly, Nothing)

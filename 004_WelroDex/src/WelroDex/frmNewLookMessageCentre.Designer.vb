@@ -15,9 +15,9 @@ Partial Class frmNewLookMessageCentre
         Me.pnlDepartments = New System.Windows.Forms.Panel()
         Me.NewLabel2 = New WelroDex.NewLabel()
         Me.cboDepartments = New WelroDex.NewCombo()
-        Me.scmsgs = New System.Windows.Forms.SplitContainer()
+        Me.MessagesSplitContainer = New System.Windows.Forms.SplitContainer()
         Me.pnlmsg = New System.Windows.Forms.Panel()
-        Me.nltxtmsgbody = New System.Windows.Forms.TextBox()
+        Me.MessageBodyTextBox = New System.Windows.Forms.TextBox()
         Me.NewLabel5 = New WelroDex.NewLabel()
         Me.nlPnlAttach = New System.Windows.Forms.Panel()
         Me.NewLabel3 = New WelroDex.NewLabel()
@@ -43,7 +43,7 @@ Partial Class frmNewLookMessageCentre
         Me.scClockingNote = New System.Windows.Forms.SplitContainer()
         Me.lvwNotes = New WelroDex.NewListView()
         Me.Info = New System.Windows.Forms.ColumnHeader()
-        Me.pnlnotetop = New System.Windows.Forms.Panel()
+        Me.NoteTopPanel = New System.Windows.Forms.Panel()
         Me.NewLabel11 = New WelroDex.NewLabel()
         Me.pnlclocknotesmsgarea = New System.Windows.Forms.Panel()
         Me.nlchkSendTomobiles = New WelroDex.NewCheckBox()
@@ -73,10 +73,10 @@ Partial Class frmNewLookMessageCentre
         Me.pnlClockNotesTo.SuspendLayout()
         Me.pnlBottom.SuspendLayout()
         Me.pnlDepartments.SuspendLayout()
-        CType(Me.scmsgs, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.scmsgs.Panel1.SuspendLayout()
-        Me.scmsgs.Panel2.SuspendLayout()
-        Me.scmsgs.SuspendLayout()
+        CType(Me.MessagesSplitContainer, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.MessagesSplitContainer.Panel1.SuspendLayout()
+        Me.MessagesSplitContainer.Panel2.SuspendLayout()
+        Me.MessagesSplitContainer.SuspendLayout()
         Me.pnlmsg.SuspendLayout()
         Me.nlPnlAttach.SuspendLayout()
         Me.pnlCosts.SuspendLayout()
@@ -85,7 +85,7 @@ Partial Class frmNewLookMessageCentre
         Me.scClockingNote.Panel1.SuspendLayout()
         Me.scClockingNote.Panel2.SuspendLayout()
         Me.scClockingNote.SuspendLayout()
-        Me.pnlnotetop.SuspendLayout()
+        Me.NoteTopPanel.SuspendLayout()
         Me.pnlclocknotesmsgarea.SuspendLayout()
         Me.pnlsportnotedesc.SuspendLayout()
         Me.SuspendLayout()
@@ -108,7 +108,7 @@ Partial Class frmNewLookMessageCentre
         '
         'scmain.Panel2
         '
-        Me.scmain.Panel2.Controls.Add(Me.scmsgs)
+        Me.scmain.Panel2.Controls.Add(Me.MessagesSplitContainer)
         Me.scmain.Panel2.Controls.Add(Me.nssMain)
         Me.scmain.Size = New System.Drawing.Size(1224, 565)
         Me.scmain.SplitterDistance = 314
@@ -236,7 +236,7 @@ Partial Class frmNewLookMessageCentre
         Me.cboDepartments.InvertBorder = False
         Me.cboDepartments.Location = New System.Drawing.Point(3, 29)
         Me.cboDepartments.Name = "cboDepartments"
-        Me.cboDepartments.Radius = 0
+        Me.cboDepartments.PopupThreshold = 0
         Me.cboDepartments.Size = New System.Drawing.Size(274, 30)
         Me.cboDepartments.Style = WelroDex.NewCombo.NewComboStyle.NORMAL
         Me.cboDepartments.TabIndex = 7
@@ -245,26 +245,26 @@ Partial Class frmNewLookMessageCentre
         '
         'scmsgs
         '
-        Me.scmsgs.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.scmsgs.Location = New System.Drawing.Point(0, 40)
-        Me.scmsgs.Name = "scmsgs"
+        Me.MessagesSplitContainer.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MessagesSplitContainer.Location = New System.Drawing.Point(0, 40)
+        Me.MessagesSplitContainer.Name = "scmsgs"
         '
         'scmsgs.Panel1
         '
-        Me.scmsgs.Panel1.Controls.Add(Me.pnlmsg)
-        Me.scmsgs.Panel1.Controls.Add(Me.pnlCosts)
-        Me.scmsgs.Panel1.Controls.Add(Me.pnlReplyTo)
+        Me.MessagesSplitContainer.Panel1.Controls.Add(Me.pnlmsg)
+        Me.MessagesSplitContainer.Panel1.Controls.Add(Me.pnlCosts)
+        Me.MessagesSplitContainer.Panel1.Controls.Add(Me.pnlReplyTo)
         '
         'scmsgs.Panel2
         '
-        Me.scmsgs.Panel2.Controls.Add(Me.scClockingNote)
-        Me.scmsgs.Size = New System.Drawing.Size(906, 525)
-        Me.scmsgs.SplitterDistance = 441
-        Me.scmsgs.TabIndex = 91
+        Me.MessagesSplitContainer.Panel2.Controls.Add(Me.scClockingNote)
+        Me.MessagesSplitContainer.Size = New System.Drawing.Size(906, 525)
+        Me.MessagesSplitContainer.SplitterDistance = 441
+        Me.MessagesSplitContainer.TabIndex = 91
         '
         'pnlmsg
         '
-        Me.pnlmsg.Controls.Add(Me.nltxtmsgbody)
+        Me.pnlmsg.Controls.Add(Me.MessageBodyTextBox)
         Me.pnlmsg.Controls.Add(Me.NewLabel5)
         Me.pnlmsg.Controls.Add(Me.nlPnlAttach)
         Me.pnlmsg.Dock = System.Windows.Forms.DockStyle.Fill
@@ -275,14 +275,14 @@ Partial Class frmNewLookMessageCentre
         '
         'nltxtmsgbody
         '
-        Me.nltxtmsgbody.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.nltxtmsgbody.Font = New System.Drawing.Font(StringTable.StringTable.GetMessageText(213860), 9.749999!, System.Drawing.FontStyle.Bold)
-        Me.nltxtmsgbody.Location = New System.Drawing.Point(0, 18)
-        Me.nltxtmsgbody.Multiline = True
-        Me.nltxtmsgbody.Name = "nltxtmsgbody"
-        Me.nltxtmsgbody.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.nltxtmsgbody.Size = New System.Drawing.Size(253, 193)
-        Me.nltxtmsgbody.TabIndex = 87
+        Me.MessageBodyTextBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MessageBodyTextBox.Font = New System.Drawing.Font(StringTable.StringTable.GetMessageText(213860), 9.749999!, System.Drawing.FontStyle.Bold)
+        Me.MessageBodyTextBox.Location = New System.Drawing.Point(0, 18)
+        Me.MessageBodyTextBox.Multiline = True
+        Me.MessageBodyTextBox.Name = "nltxtmsgbody"
+        Me.MessageBodyTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.MessageBodyTextBox.Size = New System.Drawing.Size(253, 193)
+        Me.MessageBodyTextBox.TabIndex = 87
         '
         'NewLabel5
         '
@@ -566,7 +566,7 @@ Partial Class frmNewLookMessageCentre
         'scClockingNote.Panel1
         '
         Me.scClockingNote.Panel1.Controls.Add(Me.lvwNotes)
-        Me.scClockingNote.Panel1.Controls.Add(Me.pnlnotetop)
+        Me.scClockingNote.Panel1.Controls.Add(Me.NoteTopPanel)
         '
         'scClockingNote.Panel2
         '
@@ -599,8 +599,8 @@ Partial Class frmNewLookMessageCentre
         Me.lvwNotes.TabIndex = 1
         Me.lvwNotes.TopBorderColor = Nothing
         Me.lvwNotes.UseCompatibleStateImageBehavior = False
-        Me.lvwNotes.UseLast2CharsImageIndex = False
-        Me.lvwNotes.UseLastCharCheckboxStatus = False
+        Me.lvwNotes.UseLast2CharsOfSubItemAsImageIndex = False
+        Me.lvwNotes.UseLastCharOfSubItemAsCheckboxStatus = False
         '
         'Info
         '
@@ -609,12 +609,12 @@ Partial Class frmNewLookMessageCentre
         '
         'pnlnotetop
         '
-        Me.pnlnotetop.Controls.Add(Me.NewLabel11)
-        Me.pnlnotetop.Dock = System.Windows.Forms.DockStyle.Top
-        Me.pnlnotetop.Location = New System.Drawing.Point(0, 0)
-        Me.pnlnotetop.Name = "pnlnotetop"
-        Me.pnlnotetop.Size = New System.Drawing.Size(461, 36)
-        Me.pnlnotetop.TabIndex = 0
+        Me.NoteTopPanel.Controls.Add(Me.NewLabel11)
+        Me.NoteTopPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.NoteTopPanel.Location = New System.Drawing.Point(0, 0)
+        Me.NoteTopPanel.Name = "pnlnotetop"
+        Me.NoteTopPanel.Size = New System.Drawing.Size(461, 36)
+        Me.NoteTopPanel.TabIndex = 0
         '
         'NewLabel11
         '
@@ -730,12 +730,12 @@ Partial Class frmNewLookMessageCentre
         Me.dtClockNoteStart.MaximumSize = New System.Drawing.Size(145, 33)
         Me.dtClockNoteStart.MinimumSize = New System.Drawing.Size(145, 33)
         Me.dtClockNoteStart.Name = "dtClockNoteStart"
-        Me.dtClockNoteStart.PickerWidth = 130
+        Me.dtClockNoteStart.SetWidth = 130
         Me.dtClockNoteStart.Size = New System.Drawing.Size(145, 33)
         Me.dtClockNoteStart.Style = WelroDex.NewDateTimePicker.PickerStyle.DATE
         Me.dtClockNoteStart.TabIndex = 82
         Me.dtClockNoteStart.TabStop = False
-        Me.dtClockNoteStart.ExtendedDateFormat = False
+        Me.dtClockNoteStart.UseExtendedDateFormat = False
         '
         'btnNewNote
         '
@@ -796,12 +796,12 @@ Partial Class frmNewLookMessageCentre
         Me.dtClockNoteEnd.MaximumSize = New System.Drawing.Size(145, 33)
         Me.dtClockNoteEnd.MinimumSize = New System.Drawing.Size(145, 33)
         Me.dtClockNoteEnd.Name = "dtClockNoteEnd"
-        Me.dtClockNoteEnd.PickerWidth = 130
+        Me.dtClockNoteEnd.SetWidth = 130
         Me.dtClockNoteEnd.Size = New System.Drawing.Size(145, 33)
         Me.dtClockNoteEnd.Style = WelroDex.NewDateTimePicker.PickerStyle.DATE
         Me.dtClockNoteEnd.TabIndex = 84
         Me.dtClockNoteEnd.TabStop = False
-        Me.dtClockNoteEnd.ExtendedDateFormat = False
+        Me.dtClockNoteEnd.UseExtendedDateFormat = False
         '
         'txtNotes
         '
@@ -872,11 +872,11 @@ Partial Class frmNewLookMessageCentre
         '
         Me.nssMain.SetAllowWrap(False)
         Me.nssMain.BackColor = System.Drawing.Color.White
-        Me.nssMain.AdapterLevel = 3
-        Me.nssMain.AdapterSpan = 160
+        Me.nssMain.SetGapSize(3)
+        Me.nssMain.SetButtonWidthValue(160)
         Me.nssMain.Dock = System.Windows.Forms.DockStyle.Top
         Me.nssMain.Font = New System.Drawing.Font(StringTable.StringTable.GetMessageText(213860), 9.749999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.nssMain.AdapterText = Nothing
+        Me.nssMain.SetSearchText(Nothing)
         Me.nssMain.Items = CType(resources.GetObject(StringTable.StringTable.GetMessageText(856690)), System.Collections.Generic.List(Of String))
         Me.nssMain.Location = New System.Drawing.Point(0, 0)
         Me.nssMain.Margin = New System.Windows.Forms.Padding(4)
@@ -884,7 +884,7 @@ Partial Class frmNewLookMessageCentre
         Me.nssMain.MinimumSize = New System.Drawing.Size(375, 40)
         Me.nssMain.Name = "nssMain"
         Me.nssMain.SetFontSize(9.749999!)
-        Me.nssMain.AdapterOffset = 160
+        Me.nssMain.SetButtonWidth(160)
         Me.nssMain.SelectedIndex = 0
         Me.nssMain.Size = New System.Drawing.Size(906, 40)
         Me.nssMain.TabIndex = 87
@@ -930,7 +930,7 @@ Partial Class frmNewLookMessageCentre
         'NewTitleBar1
         '
         Me.NewTitleBar1.BackColor = System.Drawing.Color.White
-        Me.NewTitleBar1.HoverBackground = System.Drawing.Color.FromArgb(63, 63, 65)
+        Me.NewTitleBar1.ButtonHoverBackground = System.Drawing.Color.FromArgb(63, 63, 65)
         Me.NewTitleBar1.ControlBoxImageColor = System.Drawing.Color.DarkGray
         Me.NewTitleBar1.Dock = System.Windows.Forms.DockStyle.Top
         Me.NewTitleBar1.ForeColor = System.Drawing.Color.Black
@@ -978,10 +978,10 @@ Partial Class frmNewLookMessageCentre
         Me.pnlBottom.PerformLayout()
         Me.pnlDepartments.ResumeLayout(False)
         Me.pnlDepartments.PerformLayout()
-        Me.scmsgs.Panel1.ResumeLayout(False)
-        Me.scmsgs.Panel2.ResumeLayout(False)
-        CType(Me.scmsgs, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.scmsgs.ResumeLayout(False)
+        Me.MessagesSplitContainer.Panel1.ResumeLayout(False)
+        Me.MessagesSplitContainer.Panel2.ResumeLayout(False)
+        CType(Me.MessagesSplitContainer, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.MessagesSplitContainer.ResumeLayout(False)
         Me.pnlmsg.ResumeLayout(False)
         Me.pnlmsg.PerformLayout()
         Me.nlPnlAttach.ResumeLayout(False)
@@ -994,8 +994,8 @@ Partial Class frmNewLookMessageCentre
         Me.scClockingNote.Panel2.ResumeLayout(False)
         CType(Me.scClockingNote, System.ComponentModel.ISupportInitialize).EndInit()
         Me.scClockingNote.ResumeLayout(False)
-        Me.pnlnotetop.ResumeLayout(False)
-        Me.pnlnotetop.PerformLayout()
+        Me.NoteTopPanel.ResumeLayout(False)
+        Me.NoteTopPanel.PerformLayout()
         Me.pnlclocknotesmsgarea.ResumeLayout(False)
         Me.pnlclocknotesmsgarea.PerformLayout()
         Me.pnlsportnotedesc.ResumeLayout(False)

@@ -11,7 +11,7 @@ Partial Public Class frmNewLookMessageCentre
     ''' a new instance moves the handlers to that instance.
     ''' </summary>
     Friend WithEvents NewTitleBar1 As NewTitleBar
-    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents scmain As System.Windows.Forms.SplitContainer
     Friend WithEvents pnlDepartments As System.Windows.Forms.Panel
     Friend WithEvents pnlBottom As System.Windows.Forms.Panel
@@ -114,5 +114,136 @@ Partial Public Class frmNewLookMessageCentre
         End Try
     End Sub
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetStringResource(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ChooseValue(ByVal condition As Boolean, ByVal truePart As Object, ByVal falsePart As Object) As Object
+        Return Global.App.RosterHelpers.ChooseValue(condition, truePart, falsePart)
+    End Function
+
+    Friend Shared Function ConcatFourStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+        Return Global.WelroDex.Xero.modXero.ConcatFourStrings(first, second, third, fourth)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetFileSystem(ByVal computer As Object) As Object
+        Return Global.App.RosterHelpers.GetFileSystem(computer)
+    End Function
+
+    Friend Shared Function GetSmsUsageCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetSmsUsageCount(target)
+    End Function
+
+    Friend Shared Function GetStringListCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetStringListCount(target)
+    End Function
+
+    Friend Shared Function GetTextBoxText(ByVal target As Object) As Object
+        Return Global.WelroDex.frmSMSSend.GetTextBoxText(target)
+    End Function
+
+    Friend Shared Function IntToText(ByVal value As Integer) As Object
+        Return Global.CompilerShims.RosterHelpers.IntToText(value)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Shared Function ReplaceText(ByVal text As Object, ByVal oldValue As Object, ByVal newValue As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ReplaceText(text, oldValue, newValue)
+    End Function
+
+    Friend Shared Function ToStringValue(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToStringValue(text)
+    End Function
+
+    Friend Shared Function TrimText(ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.TrimText(text)
+    End Function
+
+    Friend Shared Function GetClockNoteEndPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).dtClockNoteEnd
+    End Function
+
+    Friend Shared Function GetClockNoteStartPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).dtClockNoteStart
+    End Function
+
+    Friend Shared Function GetClockNotesToPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).pnlClockNotesTo
+    End Function
+
+    Friend Shared Function GetClockNoteTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).txtclocknote
+    End Function
+
+    Friend Shared Function GetCostsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).pnlCosts
+    End Function
+
+    Friend Shared Function GetCountLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nllblCount
+    End Function
+
+    Friend Shared Function GetEmailSubjectTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nltxtEmailSubject
+    End Function
+
+    Friend Shared Function GetFromEmailTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nltxtFromEmail
+    End Function
+
+    Friend Shared Function GetMainSplitter(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).scmain
+    End Function
+
+    Friend Shared Function GetMessageBodyTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).MessageBodyTextBox
+    End Function
+
+    Friend Shared Function GetNewTextBoxText(ByVal target As Object) As Object
+        Return DirectCast(target, NewTextBox).Text
+    End Function
+
+    Friend Shared Function GetNotesListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).lvwNotes
+    End Function
+
+    Friend Shared Function GetNotesTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).txtNotes
+    End Function
+
+    Friend Shared Function GetNoteToStaffRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).rdNoteToStaff
+    End Function
+
+    Friend Shared Function GetReadReceiptCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nlchkReadReceipt
+    End Function
+
+    Friend Shared Function GetSendToMobilesCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nlchkSendTomobiles
+    End Function
+
+    Friend Shared Function GetUserName(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).UserName
+    End Function
+
+    Friend Shared Function GetStaffGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nlGrdStaff
+    End Function
 End Class
 End Namespace

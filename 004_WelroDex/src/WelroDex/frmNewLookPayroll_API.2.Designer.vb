@@ -2,7 +2,7 @@ Namespace WelroDex
 Partial Class frmNewLookPayroll_API
     Inherits frmPayroll_API
     Friend WithEvents nlpMain As System.Windows.Forms.Panel
-    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents pnlTop As System.Windows.Forms.Panel
     Friend WithEvents nbtExport As NewButton
     Friend WithEvents nlpReady As System.Windows.Forms.Panel

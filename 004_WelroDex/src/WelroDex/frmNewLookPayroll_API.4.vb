@@ -131,7 +131,7 @@ Partial Public Class frmNewLookPayroll_API
         ReadPayGroups(BatchCode)
 
         ' Uses the group in force at the current time.
-        If _comodFiles.Groups.GetGroupAtPeriod(Now).UsesAccruals Then
+        If _comodFiles.Groups.GetPayGroupAt(Now).UsesAccruals Then
             Return True
         Else
             Return False

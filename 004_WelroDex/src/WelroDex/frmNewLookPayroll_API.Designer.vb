@@ -159,18 +159,18 @@ Partial Class frmNewLookPayroll_API
         '
         '_Label5
         '
-        Me._Label5.Location = New System.Drawing.Point(100, 100)
-        Me._Label5.Visible = False
+        Me.Label5.Location = New System.Drawing.Point(100, 100)
+        Me.Label5.Visible = False
         '
         '_Label3
         '
-        Me._Label3.Location = New System.Drawing.Point(100, 100)
-        Me._Label3.Visible = False
+        Me.Label3.Location = New System.Drawing.Point(100, 100)
+        Me.Label3.Visible = False
         '
         '_Label4
         '
-        Me._Label4.Location = New System.Drawing.Point(100, 100)
-        Me._Label4.Visible = False
+        Me.Label4.Location = New System.Drawing.Point(100, 100)
+        Me.Label4.Visible = False
         '
         'btnSelBlue
         '
@@ -669,10 +669,10 @@ Partial Class frmNewLookPayroll_API
         Me.nssMain.SetAllowWrap(False)
         Me.nssMain.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.nssMain.BackColor = System.Drawing.Color.White
-        Me.nssMain.Spacing = 3
-        Me.nssMain.Count = 180
+        Me.nssMain.SetGapSize(3)
+        Me.nssMain.SetButtonWidthValue(180)
         Me.nssMain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.749999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.nssMain.Title = ""
+        Me.nssMain.SetSearchText("")
         Me.nssMain.Items = CType(resources.GetObject("nssMain.Items"), System.Collections.Generic.List(Of String))
         Me.nssMain.Location = New System.Drawing.Point(2, 125)
         Me.nssMain.Margin = New System.Windows.Forms.Padding(4)
@@ -680,7 +680,7 @@ Partial Class frmNewLookPayroll_API
         Me.nssMain.MinimumSize = New System.Drawing.Size(600, 40)
         Me.nssMain.Name = "nssMain"
         Me.nssMain.SetFontSize(9.749999!)
-        Me.nssMain.Offset = 180
+        Me.nssMain.SetButtonWidth(180)
         Me.nssMain.SelectedIndex = 0
         Me.nssMain.Size = New System.Drawing.Size(689, 40)
         Me.nssMain.TabIndex = 268
@@ -724,9 +724,9 @@ Partial Class frmNewLookPayroll_API
         Me.Controls.Add(Me.btnGO)
         Me.Controls.Add(Me.btnPrintOverlapHours)
         Me.Controls.Add(Me.nlpMain)
-        Me.Controls.Add(Me._Label5)
-        Me.Controls.Add(Me._Label3)
-        Me.Controls.Add(Me._Label4)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label4)
         Me.DoubleBuffered = True
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Margin = New System.Windows.Forms.Padding(4)
@@ -740,9 +740,9 @@ Partial Class frmNewLookPayroll_API
         Me.Controls.SetChildIndex(Me.pnlProgress, 0)
         Me.Controls.SetChildIndex(Me.btnOutputPath, 0)
         Me.Controls.SetChildIndex(Me.dtpEndingOn, 0)
-        Me.Controls.SetChildIndex(Me._Label4, 0)
-        Me.Controls.SetChildIndex(Me._Label3, 0)
-        Me.Controls.SetChildIndex(Me._Label5, 0)
+        Me.Controls.SetChildIndex(Me.Label4, 0)
+        Me.Controls.SetChildIndex(Me.Label3, 0)
+        Me.Controls.SetChildIndex(Me.Label5, 0)
         Me.Controls.SetChildIndex(Me.nlpMain, 0)
         Me.Controls.SetChildIndex(Me.btnPrintOverlapHours, 0)
         Me.Controls.SetChildIndex(Me.btnGO, 0)

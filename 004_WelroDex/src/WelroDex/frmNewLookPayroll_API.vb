@@ -25,5 +25,33 @@ Partial Public Class frmNewLookPayroll_API
             MyBase.Dispose(disposing)
         End Try
     End Sub
+
+    Friend Shared Function GetDataItem(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetComboText(ByVal target As Object) As Object
+        Return Global.WelroDex.frmSMSSend.GetComboText(target)
+    End Function
+
+    Friend Shared Function GetWhiteColor() As Color
+        Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
+    End Function
+
+    Friend Shared Sub SetCheckBoxChecked(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetCheckBoxChecked(target, value)
+    End Sub
+
+    Friend Shared Function GetNotSubmittedListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookPayroll_API).nlvNotSubmitted
+    End Function
+
+    Friend Shared Sub SetControlVisible18(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetNewListViewFontPaddingPoints(ByVal target As Object, ByVal value As Single)
+        DirectCast(target, NewListView).FontPaddingPoints = value
+    End Sub
 End Class
 End Namespace

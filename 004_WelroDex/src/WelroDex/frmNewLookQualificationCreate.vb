@@ -26,17 +26,17 @@ Public Class frmNewLookQualificationCreate
     ''' counterpart.
     ''' </summary>
     Private Sub ReplaceOldControls()
-        DesignerHelpers.ExternalProvider.ReplaceControl(txtQualification, ntbName)
-        DesignerHelpers.ExternalProvider.ReplaceControl(chkRequireRenewal, nckRequireRenewal)
-        DesignerHelpers.ExternalProvider.ReplaceControl(chkShowNotification, nckNotification)
+        AppSettings.ControlHelpers.ReplaceControl(txtQualification, ntbName)
+        AppSettings.ControlHelpers.ReplaceControl(chkRequireRenewal, nckRequireRenewal)
+        AppSettings.ControlHelpers.ReplaceControl(chkShowNotification, nckNotification)
         ' nudNotification sits inside nckNotification, so it moves with that group check; only its
         ' numeric settings are copied here.
-        DesignerHelpers.ExternalProvider.CopyNumericUpDownSettings(updNotificationMonths, nudNotification)
-        DesignerHelpers.ExternalProvider.ReplaceControl(btnBGColour, nbtBackground)
-        DesignerHelpers.ExternalProvider.ReplaceControl(btnTextColour, nbtText)
-        DesignerHelpers.ExternalProvider.ReplaceControl(lblColoursOnlyShownMessage, nlbCompactOnly)
-        DesignerHelpers.ExternalProvider.ReplaceControl(btnOK, nbtDone)
-        DesignerHelpers.ExternalProvider.ReplaceControl(btnCancel, nbtCancel)
+        AppSettings.ControlHelpers.CopyNumericUpDownSettings(updNotificationMonths, nudNotification)
+        AppSettings.ControlHelpers.ReplaceControl(btnBGColour, nbtBackground)
+        AppSettings.ControlHelpers.ReplaceControl(btnTextColour, nbtText)
+        AppSettings.ControlHelpers.ReplaceControl(lblColoursOnlyShownMessage, nlbCompactOnly)
+        AppSettings.ControlHelpers.ReplaceControl(btnOK, nbtDone)
+        AppSettings.ControlHelpers.ReplaceControl(btnCancel, nbtCancel)
     End Sub
 
 End Class

@@ -24,7 +24,7 @@ Partial Class frmNewLookReports : Inherits WelroDex.frmConsolidatedReports2
     Friend WithEvents pnlMain As Panel
     Friend WithEvents pnlTop As Panel
     Friend WithEvents pnlBelowTop As Panel
-    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents nlpReports As Panel
     Friend WithEvents nbtReport_0 As WelroDex.NewButton
     Friend WithEvents nbtReport_19 As WelroDex.NewButton

@@ -3,5 +3,36 @@ Partial Public Class frmNewLookReports
     Inherits frmConsolidatedReports2
     ' - Custom Controls
 
+        Friend Shared Function ResolveFromIndex(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Sub SetControlBackColor(ByVal target As Object, ByVal value As Color)
+            Global.App.RosterSelection.DayGroupForm.SetControlBackColor(target, value)
+        End Sub
+
+        Friend Shared Function GetBelowTopPanel(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookReports).pnlBelowTop
+        End Function
+
+        Friend Shared Function GetMainMenuStrip2(ByVal target As Object) As Object
+            Return DirectCast(target, Form).MainMenuStrip
+        End Function
+
+        Friend Shared Function GetNssMain(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookReports).nssMain
+        End Function
+
+        Friend Shared Function GetReportsPanel(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookReports).nlpReports
+        End Function
+
+        Friend Shared Function GetSearchBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookReports).ntbSearch
+        End Function
+
+        Friend Shared Function GetTopPanel(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookReports).pnlTop
+        End Function
 End Class
 End Namespace

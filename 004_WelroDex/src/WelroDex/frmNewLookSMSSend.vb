@@ -55,7 +55,7 @@ Public Class frmNewLookSMSSend
                 For t = 0 To ss
                     SelectedDepts.Add(cboDepartments.CheckedItems(t).ToString())
                 Next
-                If Not Global.Roster.Comparison.RosterComparison.HasCommonItems(Depts, SelectedDepts) Then Return False
+                If Not Global.RosterComparisons.RosterComparison.HasCommonItems(Depts, SelectedDepts) Then Return False
             End If
         End If
         Return True

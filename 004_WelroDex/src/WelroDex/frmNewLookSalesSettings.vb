@@ -42,5 +42,8 @@ Partial Public Class frmNewLookSalesSettings
     ''' </summary>
     Private Shared _activeInstance As frmNewLookSalesSettings
 
+    Friend Shared Function LookupByCode(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

@@ -37,5 +37,8 @@ Partial Public Class frmNewLookSettingsDepartments_API
 
 #End Region
 
+    Friend Shared Sub CloseForm4(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
 End Class
 End Namespace

@@ -404,7 +404,7 @@ Partial Class frmNewLookSettingsGeneral
         'ntbReplyTo
         '
         Me.ntbReplyTo.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.ntbReplyTo.EditMask = Nothing
+        Me.ntbReplyTo.EditMaskActual = Nothing
         Me.ntbReplyTo.EnableScrollBar = False
         Me.ntbReplyTo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.749999!, System.Drawing.FontStyle.Bold)
         Me.ntbReplyTo.HintText = ""
@@ -690,12 +690,12 @@ Partial Class frmNewLookSettingsGeneral
         Me.NewTitleBar1.Location = New System.Drawing.Point(3, 3)
         Me.NewTitleBar1.Name = "NewTitleBar1"
         Me.NewTitleBar1.Resizable = False
-        Me.NewTitleBar1.ShowControlBox = True
+        Me.NewTitleBar1.RoundedCorners = True
         Me.NewTitleBar1.Size = New System.Drawing.Size(882, 96)
         Me.NewTitleBar1.TabIndex = 64
         Me.NewTitleBar1.Text = "General Settings"
         Me.NewTitleBar1.TextStyle = NewTitleBar.TEXT_STYLE.LeftCorner
-        Me.NewTitleBar1.UseFormText = True
+        Me.NewTitleBar1.TitleVisible = True
         '
         'frmNewLookSettingsGeneral
         '

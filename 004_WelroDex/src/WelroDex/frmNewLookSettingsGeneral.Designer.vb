@@ -59,7 +59,7 @@ Partial Public Class frmNewLookSettingsGeneral
     Friend WithEvents pnlControls As System.Windows.Forms.Panel
     Friend WithEvents pnlBottom As System.Windows.Forms.Panel
     Friend WithEvents nlchkMobileClockingByDefault As NewCheckBox
-    Friend WithEvents tpInfo As System.Windows.Forms.ToolTip
+    Friend WithEvents TipInfo As System.Windows.Forms.ToolTip
 
 #Region "Private variables"
 

@@ -123,5 +123,8 @@ Partial Public Class frmNewLookSettingsGeneral
         Me.Close()
     End Sub
 
+    Friend Shared Function ResolveFromIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

@@ -304,8 +304,8 @@ Partial Public Class frmNewLookSettingsLeave
         '
         Me.nssMain.AutoScroll = False
         Me.nssMain.BackColor = System.Drawing.Color.White
-        Me.nssMain.ButtonSpacing = 3
-        Me.nssMain.ButtonWidth = 150
+        Me.nssMain.SetGapSize(3)
+        Me.nssMain.SetButtonWidthValue(150)
         Me.nssMain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.749999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.nssMain.SetSearchText(Nothing)
         Me.nssMain.Items = CType(resources.GetObject("nssMain.Items"), System.Collections.Generic.List(Of String))
@@ -314,8 +314,8 @@ Partial Public Class frmNewLookSettingsLeave
         Me.nssMain.MaximumSize = New System.Drawing.Size(3840, 40)
         Me.nssMain.MinimumSize = New System.Drawing.Size(375, 40)
         Me.nssMain.Name = "nssMain"
-        Me.nssMain.PanelFontSize = 9.749999!
-        Me.nssMain.PanelWidth = 150
+        Me.nssMain.SetFontSize(9.749999!)
+        Me.nssMain.SetButtonWidth(150)
         Me.nssMain.SelectedIndex = 0
         Me.nssMain.Size = New System.Drawing.Size(1012, 40)
         Me.nssMain.TabIndex = 169

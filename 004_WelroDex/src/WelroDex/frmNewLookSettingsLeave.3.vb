@@ -151,7 +151,7 @@ Partial Public Class frmNewLookSettingsLeave
     End Sub
 
     Friend Shared Sub AssignLeaveTypeList(ByVal target As Object, ByVal value As Object)
-        CType(target, frmNewLookSettingsLeave).nclLeaveType = CType(value, NewCheckedListBox)
+        CType(target, frmNewLookSettingsLeave).nclbLeaveRoles = CType(value, NewCheckedListBox)
     End Sub
 
     Friend Shared Sub AssignDateRestrictPanel(ByVal target As Object, ByVal value As Object)
@@ -240,5 +240,32 @@ Partial Public Class frmNewLookSettingsLeave
 
 #End Region
 
+    Friend Shared Function GetItemByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub CloseForm5(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function CompareStrings19(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function GetDateRestrictPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsLeave).nlpDateRestrict
+    End Function
+
+    Friend Shared Function GetRosterPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsLeave).nlpRoster
+    End Function
+
+    Friend Shared Sub SetControlVisible23(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetRadioChecked(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, RadioButton).Checked = value
+    End Sub
 End Class
 End Namespace

@@ -3,8 +3,8 @@ Partial Class frmNewLookSettingsLeave
     Inherits WelroDex.frmSportalLeaveRequestRestrictions
 
     Friend WithEvents NewTitleBar1 As NewTitleBar
-    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
-    Friend WithEvents nclLeaveType As NewCheckedListBox
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
+    Friend WithEvents nclbLeaveRoles As NewCheckedListBox
     Friend WithEvents nlpDateRestrict As System.Windows.Forms.Panel
     Friend WithEvents NewLabel1 As NewLabel
     Friend WithEvents nbtReload As NewButton

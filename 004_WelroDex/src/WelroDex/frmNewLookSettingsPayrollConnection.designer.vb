@@ -21,7 +21,7 @@ Partial Class frmNewLookSettingsPayrollConnection
     Friend WithEvents NewTitleBar1 As NewTitleBar
     Friend WithEvents nbtDone As NewButton
     Friend WithEvents nbtCancel As NewButton
-    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents nlpCredentials As System.Windows.Forms.Panel
 
 

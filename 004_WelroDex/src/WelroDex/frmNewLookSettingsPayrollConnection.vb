@@ -38,133 +38,133 @@ Namespace WelroDex
             ' that returns the wrong type makes the DirectCast throw InvalidCastException.
             oControl1 = CType(GetStoreCredentialsCheck3(Me), Control)
             oControl2 = CType(GetStoreCredentialsCheck2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetStoreCredentialsGloballyCheck(Me, DirectCast(oControl2, NewCheckBox))
             SetStoreCredentialsCheck(Me, DirectCast(oControl1, CheckBox))
 
             oControl2 = CType(GetMyobEmailLabel2(Me), Control)
             oControl1 = CType(GetMyobEmailLabel3(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlbMyMYOBEmail = DirectCast(oControl1, NewLabel)
             SetMyobEmailLabel2(Me, DirectCast(oControl2, Label))
 
             oControl1 = CType(GetMyobEmailText(Me), Control)
             oControl2 = ntbMyMYOBEmail
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetMyobEmailTextBox(Me, DirectCast(oControl2, NewTextBox))
             SetMyobEmailText(Me, DirectCast(oControl1, TextBox))
 
             oControl2 = lblMyMYOBPassword
             oControl1 = CType(GetMyobPasswordLabel2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetMyobPasswordLabel(Me, DirectCast(oControl1, NewLabel))
             lblMyMYOBPassword = DirectCast(oControl2, Label)
 
             oControl1 = CType(GetMyobPasswordText(Me), Control)
             oControl2 = CType(GetMyobPasswordTextBox(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetMyobPasswordTextBox(Me, DirectCast(oControl2, NewTextBox))
             SetMyobPasswordText(Me, DirectCast(oControl1, TextBox))
 
             oControl2 = lblUserId
             oControl1 = CType(GetUserIdLabel2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetUserIdLabel(Me, DirectCast(oControl1, NewLabel))
             lblUserId = DirectCast(oControl2, Label)
 
             oControl1 = CType(GetUserIdText(Me), Control)
             oControl2 = ntbUserID
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetUserIdTextBox(Me, DirectCast(oControl2, NewTextBox))
             txtUserID = DirectCast(oControl1, TextBox)
 
             oControl2 = CType(GetPasswordLabel3(Me), Control)
             oControl1 = CType(GetPasswordLabel2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetPasswordLabel(Me, DirectCast(oControl1, NewLabel))
             lblPassword = DirectCast(oControl2, Label)
 
             oControl1 = txtPassword
             oControl2 = ntbPassword
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetPasswordTextBox(Me, DirectCast(oControl2, NewTextBox))
             txtPassword = DirectCast(oControl1, TextBox)
 
             oControl2 = CType(GetMyobIpCheck(Me), Control)
             oControl1 = CType(GetMyobHostedCheck(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetMyobHostedGroup(Me, DirectCast(oControl1, NewGroupCheck))
             SetMyobIpGroupCheck(Me, DirectCast(oControl2, uctGroupCheck))
 
             oControl1 = CType(GetMyobIpText(Me), Control)
             oControl2 = ntbMYOBHosted
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetMyobHostedTextBox(Me, DirectCast(oControl2, NewTextBox))
             SetMyobIpText(Me, DirectCast(oControl1, TextBox))
 
             oControl2 = CType(GetPromptCheck2(Me), Control)
             oControl1 = CType(GetPromptForCredentialsCheck(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nckPromptForCredentials = DirectCast(oControl1, NewCheckBox)
             chkPrompt = DirectCast(oControl2, CheckBox)
 
             oControl1 = CType(GetXeroManualCheck2(Me), Control)
             oControl2 = CType(GetManualAuthCheck(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nckManualAuth = DirectCast(oControl2, NewGroupCheck)
             chkXeroManual = DirectCast(oControl1, uctGroupCheck)
 
             oControl2 = CType(GetXeroFullManualCheck2(Me), Control)
             oControl1 = CType(GetFullManualAuthCheck(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlchkFullManualAuth = DirectCast(oControl1, NewCheckBox)
             chkXeroFullManual = DirectCast(oControl2, CheckBox)
 
             oControl1 = CType(GetMyobCheck2(Me), Control)
             oControl2 = CType(GetPlusRadio(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetPlusRadio(Me, DirectCast(oControl2, NewRadioButton))
             SetMyobRadio(Me, DirectCast(oControl1, RadioButton))
 
             oControl2 = chkPremier
             oControl1 = CType(GetPremierRadio2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nraPremier = DirectCast(oControl1, NewRadioButton)
             chkPremier = DirectCast(oControl2, RadioButton)
 
             oControl1 = CType(GetEnterpriseRadio2(Me), Control)
             oControl2 = CType(GetEnterpriseRadio3(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nraEnterprise = DirectCast(oControl2, NewRadioButton)
             SetEnterpriseRadio3(Me, DirectCast(oControl1, RadioButton))
 
             oControl2 = lblConnect
             oControl1 = nlbConnectType
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlbConnectType = DirectCast(oControl1, NewLabel)
             lblConnect = DirectCast(oControl2, Label)
 
             oControl1 = CType(GetConnectCombo2(Me), Control)
             oControl2 = CType(GetConnectTypeCombo(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetConnectTypeCombo(Me, DirectCast(oControl2, NewCombo))
             SetConnectCombo2(Me, DirectCast(oControl1, ComboBox))
 
             oControl2 = CType(GetDriverLabel2(Me), Control)
             oControl1 = nlbDriver
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlbDriver = DirectCast(oControl1, NewLabel)
             lblDriver = DirectCast(oControl2, Label)
 
             oControl1 = CType(GetDriverCombo2(Me), Control)
             oControl2 = CType(GetDriverCombo3(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetDriverCombo(Me, DirectCast(oControl2, NewCombo))
             cboDriver = DirectCast(oControl1, ComboBox)
 
             oControl2 = CType(GetRegFixButton2(Me), Control)
             oControl1 = CType(GetRegFixButton3(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetRegFixButton2(Me, DirectCast(oControl1, NewButton))
             btnRegFix = DirectCast(oControl2, Button)
 
@@ -173,97 +173,97 @@ Namespace WelroDex
             ' stored back.
             lvwOld = CType(GetFilesListView(Me), ListView)
             nlvNew = CType(GetCoFiles(Me), NewListView)
-            DesignerHelpers.ExternalProvider.CopyListViewSettings(lvwOld, nlvNew, True)
+            AppSettings.ControlHelpers.CopyListViewSettings(lvwOld, nlvNew, True)
             nlvCoFiles = nlvNew
             lvwFiles = lvwOld
 
             oControl1 = btnEdit
             oControl2 = CType(GetEditButton5(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nbtEdit = DirectCast(oControl2, NewButton)
             SetEditButton2(Me, DirectCast(oControl1, Button))
 
             oControl2 = CType(GetXeroIndividuallyCheck2(Me), Control)
             oControl1 = CType(GetProcessOneAtATime(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetProcessOneAtATimeCheck(Me, DirectCast(oControl1, NewCheckBox))
             chkXeroIndividually = DirectCast(oControl2, CheckBox)
 
             oControl1 = CType(GetAllocStartPeriodCheckBox(Me), Control)
             oControl2 = CType(GetAllocStartPeriodCheck2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nckAllocStartPeriod = DirectCast(oControl2, NewCheckBox)
             SetAllocMyobStartPeriodCheck(Me, DirectCast(oControl1, CheckBox))
 
             oControl2 = CType(GetTimesheetStatusLabel2(Me), Control)
             oControl1 = CType(GetMarkAsLabel(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlbMarkAs = DirectCast(oControl1, NewLabel)
             SetTimesheetStatusLabel(Me, DirectCast(oControl2, Label))
 
             oControl1 = cbTimesheetStatus
             oControl2 = ncoMarkAs
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetMarkAsCombo(Me, DirectCast(oControl2, NewCombo))
             cbTimesheetStatus = DirectCast(oControl1, ComboBox)
 
             oControl2 = CType(GetDefaultTrackLabel2(Me), Control)
             oControl1 = CType(GetDefaultTrackLabel4(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlbDefaultTrack = DirectCast(oControl1, NewLabel)
             lblDefaultTrack = DirectCast(oControl2, Label)
 
             oControl1 = CType(GetDefaultTrackTextBox(Me), Control)
             oControl2 = ntbDefaultTrack
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetDefaultTrackText(Me, DirectCast(oControl2, NewTextBox))
             txtDefaultTrack = DirectCast(oControl1, TextBox)
 
             oControl2 = CType(GetJobCostingCheck2(Me), Control)
             oControl1 = CType(GetJobCostingOption(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetJobCostingCheck(Me, DirectCast(oControl1, NewGroupCheck))
             chkJobCosting = DirectCast(oControl2, uctGroupCheck)
 
             oControl1 = radByDepartment
             oControl2 = CType(GetByDeptOption(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetByDeptRadio(Me, DirectCast(oControl2, NewRadioButton))
             SetByDepartmentRadio2(Me, DirectCast(oControl1, RadioButton))
 
             oControl2 = CType(GetByRoleRadioButton(Me), Control)
             oControl1 = CType(GetByRoleOption(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetByRoleRadio2(Me, DirectCast(oControl1, NewRadioButton))
             SetByRoleRadio3(Me, DirectCast(oControl2, RadioButton))
 
             oControl1 = radUpdateHourly
             oControl2 = nraUpdateRates
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nraUpdateRates = DirectCast(oControl2, NewGroupOption)
             SetUpdateHourlyOption2(Me, DirectCast(oControl1, uctGroupOption))
 
             oControl2 = CType(GetHourlyOnlyRadio(Me), Control)
             oControl1 = nraCheckRates
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetCheckRatesOption(Me, DirectCast(oControl1, NewGroupOption))
             radOnlyCheckHourly = DirectCast(oControl2, uctGroupOption)
 
             oControl1 = CType(GetNoNegOneCheck2(Me), Control)
             oControl2 = CType(GetNoNegOneCheck3(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetNoNegOneCheck2(Me, DirectCast(oControl2, NewCheckBox))
             SetNoNegOneCheck(Me, DirectCast(oControl1, CheckBox))
 
             oControl2 = CType(GetNoUpdateOrCheckHourly(Me), Control)
             oControl1 = CType(GetNoRateUpdateRadio(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetNoRateUpdateOption(Me, DirectCast(oControl1, NewGroupOption))
             SetNoUpdateOrCheckHourly(Me, DirectCast(oControl2, uctGroupOption))
 
             oControl1 = CType(GetMaxTimeoutMyobCheck(Me), Control)
             oControl2 = CType(GetMyobTimeoutCheck(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetMyobTimeoutCheck(Me, DirectCast(oControl2, NewGroupCheck))
             SetMaxTimeoutMyobCheck(Me, DirectCast(oControl1, uctGroupCheck))
 
@@ -271,73 +271,73 @@ Namespace WelroDex
             ' must be stored before they are reassigned.
             nudOld = updMaxTimeoutMYOB
             nudNew = CType(GetMyobTimeoutNumeric(Me), NewNumericUpDown)
-            DesignerHelpers.ExternalProvider.CopyNumericUpDownSettings(nudOld, nudNew)
+            AppSettings.ControlHelpers.CopyNumericUpDownSettings(nudOld, nudNew)
             SetMyobTimeoutUpDown(Me, nudNew)
             SetMaxTimeoutMyobUpDown(Me, nudOld)
 
             oControl2 = CType(GetSplitTimesheetBatchesCheck(Me), Control)
             oControl1 = CType(GetSplitTimesheetBatchesCheck2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nckSplitTimesheetBatches = DirectCast(oControl1, NewGroupCheck)
             SetSplitTimesheetBatchesCheck(Me, DirectCast(oControl2, uctGroupCheck))
 
             nudOld = CType(GetUpdateSplitTimesheetBatches(Me), NumericUpDown)
             nudNew = nudSplitTimesheetBatches
-            DesignerHelpers.ExternalProvider.CopyNumericUpDownSettings(nudOld, nudNew)
+            AppSettings.ControlHelpers.CopyNumericUpDownSettings(nudOld, nudNew)
             SetSplitTimesheetBatchesUpDown(Me, nudNew)
             SetSplitTimesheetBatchesUpDown2(Me, nudOld)
 
             oControl1 = CType(GetUnlinkApiButton2(Me), Control)
             oControl2 = nbtUnlinkAPI
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nbtUnlinkAPI = DirectCast(oControl2, NewButton)
             SetUnlinkApiButton3(Me, DirectCast(oControl1, Button))
 
             oControl2 = CType(GetTimesheetColOrderButton2(Me), Control)
             oControl1 = nbtColumnOrder
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nbtColumnOrder = DirectCast(oControl1, NewButton)
             SetTimesheetColOrderButton(Me, DirectCast(oControl2, Button))
 
             oControl1 = CType(GetDepartmentCheckBox(Me), Control)
             oControl2 = CType(GetByDepartmentCheck2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetByDepartmentCheck2(Me, DirectCast(oControl2, NewCheckBox))
             chkByDepartment = DirectCast(oControl1, CheckBox)
 
             oControl2 = CType(GetByRoleCheckBox(Me), Control)
             oControl1 = CType(GetByRoleCheck2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             ncklByRole = DirectCast(oControl1, NewCheckBox)
             SetByRoleCheckBox(Me, DirectCast(oControl2, CheckBox))
 
             oControl1 = CType(GetJobTypeCombo2(Me), Control)
             oControl2 = CType(GetJobTypeCombo(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetJobTypeCombo3(Me, DirectCast(oControl2, NewCombo))
             SetJobTypeCombo2(Me, DirectCast(oControl1, ComboBox))
 
             oControl2 = btnOK
             oControl1 = nbtDone
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetDoneButton(Me, DirectCast(oControl1, NewButton))
             btnOK = DirectCast(oControl2, Button)
 
             oControl1 = CType(GetCancelButton31(Me), Control)
             oControl2 = CType(GetCancelButton2(Me), Control)
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetCancelButton16(Me, DirectCast(oControl2, NewButton))
             SetFormCancelButton(Me, DirectCast(oControl1, Button))
 
             oControl2 = CType(GetEnableServiceItemsCheck3(Me), Control)
             oControl1 = nckEnableServiceItems
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl2, oControl1)
+            AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nckEnableServiceItems = DirectCast(oControl1, NewCheckBox)
             SetEnableServiceItemsCheck(Me, DirectCast(oControl2, CheckBox))
 
             oControl1 = CType(GetEnableSuppliersCheck3(Me), Control)
             oControl2 = nckEnableSuppliers
-            DesignerHelpers.ExternalProvider.ReplaceControl(oControl1, oControl2)
+            AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nckEnableSuppliers = DirectCast(oControl2, NewCheckBox)
             chkEnableSuppliers = DirectCast(oControl1, CheckBox)
 
@@ -983,13 +983,548 @@ Namespace WelroDex
             If PayrollFormat <> modEnums.enmPayrollFormat.SAASU Then
                 sections.Add(CStr(ResolveString(289208)))
             End If
-            CType(GetMainSection(Me), NewLookControls.MainSplitContainer).SetItems(sections)
+            CType(GetMainSection(Me), ClientControls.ButtonListPanel).SetItems(sections)
 
             ' This runs last so it sees every visibility and caption set above.
             UpdateControlVisibility()
 
         End Sub
 
+        Friend Shared Function ResolveString(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function ConcatFourStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+            Return Global.WelroDex.Xero.modXero.ConcatFourStrings(first, second, third, fourth)
+        End Function
+
+        Friend Shared Function ConcatStringArray(ByVal values As Object) As Object
+            Return Global.WelroDex.frmSMSSend.ConcatStringArray(values)
+        End Function
+
+        Friend Shared Function GetListViewColumns(ByVal a As Object) As Object
+            Return Global.RosterPrinting2.RosterPrintHelper.GetListViewColumns(a)
+        End Function
+
+        Friend Shared Sub SetTextBoxUsePasswordChar(ByVal target As Object, ByVal value As Boolean)
+            Global.WelroDex.frmLorvoNoConfig.SetTextBoxUsePasswordChar(target, value)
+        End Sub
+
+        Friend Shared Function GetAllocStartPeriodCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckAllocStartPeriod
+        End Function
+
+        Friend Shared Function GetAllocStartPeriodCheckBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckAllocStartPeriod
+        End Function
+
+        Friend Shared Function GetByDepartmentCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckByDepartment
+        End Function
+
+        Friend Shared Function GetByDeptOption(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraByDept
+        End Function
+
+        Friend Shared Function GetByRoleCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ncklByRole
+        End Function
+
+        Friend Shared Function GetByRoleCheckBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ByRoleCheckBox
+        End Function
+
+        Friend Shared Function GetByRoleOption(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraByRole
+        End Function
+
+        Friend Shared Function GetByRoleRadioButton(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ByRoleRadioButton
+        End Function
+
+        Friend Shared Function GetCancelButton2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nbtCancel
+        End Function
+
+        Friend Shared Function GetCancelButton31(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).CancelButton
+        End Function
+
+        Friend Shared Function GetCoFiles(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlvCoFiles
+        End Function
+
+        Friend Shared Function GetConnectCombo2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ConnectComboBox
+        End Function
+
+        Friend Shared Function GetConnectTypeCombo(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ncoConnectType
+        End Function
+
+        Friend Shared Function GetCredentialsPanel(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).CredentialsPanel
+        End Function
+
+        Friend Shared Function GetDefaultTrackLabel2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).DefaultTrackLabel
+        End Function
+
+        Friend Shared Function GetDefaultTrackLabel4(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlbDefaultTrack
+        End Function
+
+        Friend Shared Function GetDefaultTrackTextBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).DefaultTrackTextBox
+        End Function
+
+        Friend Shared Function GetDriverCombo2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).DriverComboBox
+        End Function
+
+        Friend Shared Function GetDriverCombo3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ncoDriver
+        End Function
+
+        Friend Shared Function GetDriverLabel2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).DriverLabel
+        End Function
+
+        Friend Shared Function GetDriverLabel3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).DriverLabel
+        End Function
+
+        Friend Shared Function GetEditButton5(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nbtEdit
+        End Function
+
+        Friend Shared Function GetEnableServiceItemsCheck3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).EnableServiceItemsCheckBox
+        End Function
+
+        Friend Shared Function GetEnableSuppliersCheck3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).chkEnableSuppliers
+        End Function
+
+        Friend Shared Function GetEnterpriseRadio2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).EnterpriseRadioButton
+        End Function
+
+        Friend Shared Function GetEnterpriseRadio3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraEnterprise
+        End Function
+
+        Friend Shared Function GetFilesListView(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).FilesListView
+        End Function
+
+        Friend Shared Function GetFullManualAuthCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlchkFullManualAuth
+        End Function
+
+        Friend Shared Function GetJobCostingCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).JobCostingCheck
+        End Function
+
+        Friend Shared Function GetJobCostingOption(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckJobCosting
+        End Function
+
+        Friend Shared Function GetJobTypeCombo(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ncbJobType
+        End Function
+
+        Friend Shared Function GetJobTypeCombo2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).JobTypeComboBox
+        End Function
+
+        Friend Shared Function GetManualAuthCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckManualAuth
+        End Function
+
+        Friend Shared Function GetMarkAsLabel(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlbMarkAs
+        End Function
+
+        Friend Shared Function GetMaxTimeoutMyobCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).MaxTimeoutMyobCheck
+        End Function
+
+        Friend Shared Function GetMyobEmailLabel2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobEmailLabel
+        End Function
+
+        Friend Shared Function GetMyobEmailLabel3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobEmailLabel
+        End Function
+
+        Friend Shared Function GetMyobEmailTextBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobEmailTextBox
+        End Function
+
+        Friend Shared Function GetMyobHostedCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckMYOBHosted
+        End Function
+
+        Friend Shared Function GetMyobIpCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobIpCheck
+        End Function
+
+        Friend Shared Function GetMyobNewPanel(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlpMYOBNew
+        End Function
+
+        Friend Shared Function GetMyobPasswordLabel2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobPasswordLabel
+        End Function
+
+        Friend Shared Function GetMyobPasswordTextBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).ntbMyMYOBPassword
+        End Function
+
+        Friend Shared Function GetMyobTimeoutCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckMYOBTimeout
+        End Function
+
+        Friend Shared Function GetMyobTimeoutNumeric(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nudMYOBTimeout
+        End Function
+
+        Friend Shared Function GetNoNegOneCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).NoNegOneCheckBox
+        End Function
+
+        Friend Shared Function GetNoNegOneCheck3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckNoNegOne
+        End Function
+
+        Friend Shared Function GetNoUpdateOrCheckHourly(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).radNoUpdateOrCheckHourly
+        End Function
+
+        Friend Shared Function GetPasswordLabel2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).PasswordLabel
+        End Function
+
+        Friend Shared Function GetPasswordLabel3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).PasswordLabel
+        End Function
+
+        Friend Shared Function GetPasswordTextBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).PasswordTextBox
+        End Function
+
+        Friend Shared Function GetPlusRadio(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraPlus
+        End Function
+
+        Friend Shared Function GetPremierRadio2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraPremier
+        End Function
+
+        Friend Shared Function GetProcessOneAtATime(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckProcessOneAtATime
+        End Function
+
+        Friend Shared Function GetPromptCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).PromptCheckBox
+        End Function
+
+        Friend Shared Function GetPromptForCredentialsCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckPromptForCredentials
+        End Function
+
+        Friend Shared Function GetRegFixButton2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).RegFixButton
+        End Function
+
+        Friend Shared Function GetRegFixButton3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nbtRegFix
+        End Function
+
+        Friend Shared Function GetSplitTimesheetBatchesCheck(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).SplitTimesheetBatchesCheck
+        End Function
+
+        Friend Shared Function GetSplitTimesheetBatchesCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckSplitTimesheetBatches
+        End Function
+
+        Friend Shared Function GetStoreCredentialsCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlchkStoreCredentialsGlobally
+        End Function
+
+        Friend Shared Function GetTimesheetColOrderButton2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).btnTimesheetColOrder
+        End Function
+
+        Friend Shared Function GetTimesheetStatusCombo2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).TimesheetStatusComboBox
+        End Function
+
+        Friend Shared Function GetTimesheetStatusLabel2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).TimesheetStatusLabel
+        End Function
+
+        Friend Shared Function GetUnlinkApiButton2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).UnlinkApiButton
+        End Function
+
+        Friend Shared Function GetUnlinkApiButton3(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).UnlinkApiButton
+        End Function
+
+        Friend Shared Function GetUserIdLabel2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).UserIdLabel
+        End Function
+
+        Friend Shared Function GetUserIdTextBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).UserIdTextBox
+        End Function
+
+        Friend Shared Function GetXeroFullManualCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).XeroFullManualCheckBox
+        End Function
+
+        Friend Shared Function GetXeroIndividuallyCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).XeroIndividuallyCheckBox
+        End Function
+
+        Friend Shared Function GetXeroManualCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).XeroManualCheck
+        End Function
+
+        Friend Shared Sub SetAllocMyobStartPeriodCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).chkAllocMYOBStartPeriod = DirectCast(value, CheckBox)
+        End Sub
+
+        Friend Shared Sub SetButtonText52(ByVal target As Object, ByVal value As Object)
+            Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
+        End Sub
+
+        Friend Shared Sub SetByDepartmentCheck2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nckByDepartment = DirectCast(value, NewCheckBox)
+        End Sub
+
+        Friend Shared Sub SetByDepartmentRadio2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ByDepartmentRadioButton = DirectCast(value, RadioButton)
+        End Sub
+
+        Friend Shared Sub SetByDeptRadio(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nraByDept = DirectCast(value, NewRadioButton)
+        End Sub
+
+        Friend Shared Sub SetByRoleCheckBox(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ByRoleCheckBox = DirectCast(value, CheckBox)
+        End Sub
+
+        Friend Shared Sub SetByRoleRadio2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nraByRole = DirectCast(value, NewRadioButton)
+        End Sub
+
+        Friend Shared Sub SetByRoleRadio3(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ByRoleRadioButton = DirectCast(value, RadioButton)
+        End Sub
+
+        Friend Shared Sub SetCancelButton16(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nbtCancel = DirectCast(value, NewButton)
+        End Sub
+
+        Friend Shared Sub SetCheckBoxChecked14(ByVal target As Object, ByVal value As Boolean)
+            Global.App.RosterSelection.DayGroupForm.SetCheckBoxChecked(target, value)
+        End Sub
+
+        Friend Shared Sub SetCheckRatesOption(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nraCheckRates = DirectCast(value, NewGroupOption)
+        End Sub
+
+        Friend Shared Sub SetConnectCombo2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ConnectComboBox = DirectCast(value, ComboBox)
+        End Sub
+
+        Friend Shared Sub SetConnectTypeCombo(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ncoConnectType = DirectCast(value, NewCombo)
+        End Sub
+
+        Friend Shared Sub SetControlVisible24(ByVal control As Object, ByVal visible As Boolean)
+            Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+        End Sub
+
+        Friend Shared Sub SetControlWidth(ByVal target As Object, ByVal value As Integer)
+            DirectCast(target, Control).Width = value
+        End Sub
+
+        Friend Shared Sub SetDoneButton(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nbtDone = DirectCast(value, NewButton)
+        End Sub
+
+        Friend Shared Sub SetDriverCombo(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ncoDriver = DirectCast(value, NewCombo)
+        End Sub
+
+        Friend Shared Sub SetEditButton2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).EditButton = DirectCast(value, Button)
+        End Sub
+
+        Friend Shared Sub SetEnableServiceItemsCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).EnableServiceItemsCheckBox = DirectCast(value, CheckBox)
+        End Sub
+
+        Friend Shared Sub SetEnterpriseRadio3(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).EnterpriseRadioButton = DirectCast(value, RadioButton)
+        End Sub
+
+        Friend Shared Sub SetJobCostingCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nckJobCosting = DirectCast(value, NewGroupCheck)
+        End Sub
+
+        Friend Shared Sub SetJobTypeCombo2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).JobTypeComboBox = DirectCast(value, ComboBox)
+        End Sub
+
+        Friend Shared Sub SetJobTypeCombo3(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ncbJobType = DirectCast(value, NewCombo)
+        End Sub
+
+        Friend Shared Sub SetLabelText32(ByVal target As Object, ByVal value As Object)
+            Global.WelroDex.frmLorvoNoConfig.SetLabelText(target, value)
+        End Sub
+
+        Friend Shared Sub SetMarkAsCombo(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ncoMarkAs = DirectCast(value, NewCombo)
+        End Sub
+
+        Friend Shared Sub SetMaxTimeoutMyobCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).MaxTimeoutMyobCheck = DirectCast(value, uctGroupCheck)
+        End Sub
+
+        Friend Shared Sub SetMaxTimeoutMyobUpDown(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).updMaxTimeoutMYOB = DirectCast(value, NumericUpDown)
+        End Sub
+
+        Friend Shared Sub SetMyobEmailLabel2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).MyobEmailLabel = DirectCast(value, Label)
+        End Sub
+
+        Friend Shared Sub SetMyobEmailTextBox(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ntbMyMYOBEmail = DirectCast(value, NewTextBox)
+        End Sub
+
+        Friend Shared Sub SetMyobHostedGroup(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nckMYOBHosted = DirectCast(value, NewGroupCheck)
+        End Sub
+
+        Friend Shared Sub SetMyobHostedTextBox(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ntbMYOBHosted = DirectCast(value, NewTextBox)
+        End Sub
+
+        Friend Shared Sub SetMyobPasswordLabel(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nlbMyMYOBPassword = DirectCast(value, NewLabel)
+        End Sub
+
+        Friend Shared Sub SetMyobPasswordTextBox(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ntbMyMYOBPassword = DirectCast(value, NewTextBox)
+        End Sub
+
+        Friend Shared Sub SetMyobRadio(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).MyobRadioButton = DirectCast(value, RadioButton)
+        End Sub
+
+        Friend Shared Sub SetMyobTimeoutCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nckMYOBTimeout = DirectCast(value, NewGroupCheck)
+        End Sub
+
+        Friend Shared Sub SetMyobTimeoutUpDown(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nudMYOBTimeout = DirectCast(value, NewNumericUpDown)
+        End Sub
+
+        Friend Shared Sub SetNoNegOneCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).NoNegOneCheckBox = DirectCast(value, CheckBox)
+        End Sub
+
+        Friend Shared Sub SetNoNegOneCheck2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nckNoNegOne = DirectCast(value, NewCheckBox)
+        End Sub
+
+        Friend Shared Sub SetNoRateUpdateOption(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nraNoRateUpdate = DirectCast(value, NewGroupOption)
+        End Sub
+
+        Friend Shared Sub SetNoUpdateOrCheckHourly(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).radNoUpdateOrCheckHourly = DirectCast(value, uctGroupOption)
+        End Sub
+
+        Friend Shared Sub SetPasswordLabel(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nlbPassword = DirectCast(value, NewLabel)
+        End Sub
+
+        Friend Shared Sub SetPasswordTextBox(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ntbPassword = DirectCast(value, NewTextBox)
+        End Sub
+
+        Friend Shared Sub SetPlusRadio(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nraPlus = DirectCast(value, NewRadioButton)
+        End Sub
+
+        Friend Shared Sub SetProcessOneAtATimeCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nckProcessOneAtATime = DirectCast(value, NewCheckBox)
+        End Sub
+
+        Friend Shared Sub SetRegFixButton2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nbtRegFix = DirectCast(value, NewButton)
+        End Sub
+
+        Friend Shared Sub SetSplitTimesheetBatchesCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).SplitTimesheetBatchesCheck = DirectCast(value, uctGroupCheck)
+        End Sub
+
+        Friend Shared Sub SetSplitTimesheetBatchesUpDown(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nudSplitTimesheetBatches = DirectCast(value, NewNumericUpDown)
+        End Sub
+
+        Friend Shared Sub SetSplitTimesheetBatchesUpDown2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).SplitTimesheetBatchesUpDown = DirectCast(value, NumericUpDown)
+        End Sub
+
+        Friend Shared Sub SetStoreCredentialsGloballyCheck(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nlchkStoreCredentialsGlobally = DirectCast(value, NewCheckBox)
+        End Sub
+
+        Friend Shared Sub SetTimesheetColOrderButton(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).btnTimesheetColOrder = DirectCast(value, Button)
+        End Sub
+
+        Friend Shared Sub SetTimesheetStatusLabel(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).TimesheetStatusLabel = DirectCast(value, Label)
+        End Sub
+
+        Friend Shared Sub SetUnlinkApiButton3(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).UnlinkApiButton = DirectCast(value, Button)
+        End Sub
+
+        Friend Shared Sub SetUpdateHourlyOption2(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).UpdateHourlyOption = DirectCast(value, uctGroupOption)
+        End Sub
+
+        Friend Shared Sub SetUserIdLabel(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).nlbUserID = DirectCast(value, NewLabel)
+        End Sub
+
+        Friend Shared Sub SetUserIdTextBox(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, frmNewLookSettingsPayrollConnection).ntbUserID = DirectCast(value, NewTextBox)
+        End Sub
+
+        Friend Shared Function GetMyobCheck2(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).chkMYOB
+        End Function
+
+        Friend Shared Function GetNoRateUpdateRadio(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraNoRateUpdate
+        End Function
+
+        Friend Shared Function GetUpdateRatesRadio(ByVal target As Object) As Object
+            Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraUpdateRates
+        End Function
     End Class
 
 End Namespace

@@ -249,18 +249,18 @@ Partial Class frmNewLookSettingsPayrollConnection
         '
         Me.nssMain.Enabled = False
         Me.nssMain.BackColor = Color.White
-        Me.nssMain.MaxItems = 3
-        Me.nssMain.MinItems = 160
+        Me.nssMain.SetGapSize(3)
+        Me.nssMain.SetButtonWidthValue(160)
         Me.nssMain.Font = New Font(Global.StringTable.StringTable.GetMessageText(213860), 9.749999!, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
-        Me.nssMain.DisplayText = Nothing
+        Me.nssMain.SetSearchText(Nothing)
         Me.nssMain.Items = CType(resources.GetObject(CStr(ResolveString(856690))), List(Of String))
         Me.nssMain.Location = New Point(7, 106)
         Me.nssMain.Margin = New Padding(4)
         Me.nssMain.MaximumSize = New Size(3840, 40)
         Me.nssMain.MinimumSize = New Size(375, 40)
         Me.nssMain.Name = Global.StringTable.StringTable.GetMessageText(856720)
-        Me.nssMain.ScaleFactor = 9.749999!
-        Me.nssMain.ItemHeight = 160
+        Me.nssMain.SetFontSize(9.749999!)
+        Me.nssMain.SetButtonWidth(160)
         Me.nssMain.SelectedIndex = 0
         Me.nssMain.Size = New Size(835, 40)
         Me.nssMain.TabIndex = 154
@@ -1030,7 +1030,7 @@ Partial Class frmNewLookSettingsPayrollConnection
         Me.nlvCoFiles.BorderColor = Nothing
         Me.nlvCoFiles.BorderStyle = BorderStyle.None
         Me.nlvCoFiles.Font = New Font(Global.StringTable.StringTable.GetMessageText(35298), 9.749999!, FontStyle.Bold)
-        Me.nlvCoFiles.FontPadding = 8.0!
+        Me.nlvCoFiles.FontPaddingPoints = 8.0!
         Me.nlvCoFiles.ForceLeftAlign = False
         Me.nlvCoFiles.HideHeaders = False
         Me.nlvCoFiles.HideSelection = False
@@ -1042,8 +1042,8 @@ Partial Class frmNewLookSettingsPayrollConnection
         Me.nlvCoFiles.TabIndex = 0
         Me.nlvCoFiles.TopBorderColor = Nothing
         Me.nlvCoFiles.UseCompatibleStateImageBehavior = False
-        Me.nlvCoFiles.Last2CharsImageIndex = False
-        Me.nlvCoFiles.LastCharCheckboxStatus = False
+        Me.nlvCoFiles.UseLast2CharsOfSubItemAsImageIndex = False
+        Me.nlvCoFiles.UseLastCharOfSubItemAsCheckboxStatus = False
         '
         'nbtColumnOrder
         '

@@ -21,12 +21,12 @@ Partial Public Class frmNewLookSettingsRoster
             Dim c As New ObsaTo.cls_v2_WlCustomerSitesList(activeuser)
 
             'Set values
-            c.EnablePubchange = ObsaTo.modSportal_SharedClasses.BoolToYN(uctGroupCheck1.Checked)
-            c.TreatFirstPubasPubchange = ObsaTo.modSportal_SharedClasses.BoolToYN(chkFirstTime.Checked)
+            c.EnablePubchange = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkPubChangesEnabled.Checked)
+            c.TreatFirstPubasPubchange = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkFirstPubasChange.Checked)
             c.RequireConfirm = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkRequireConfirm.Checked)
-            c.SendEmailOnApproval = ObsaTo.modSportal_SharedClasses.BoolToYN(uctGroupCheck2.Checked)
-            c.SendEmailOnPubchangebyDept = ObsaTo.modSportal_SharedClasses.BoolToYN(uctGroupCheck4.Checked)
-            c.UsePubChangeFooter = ObsaTo.modSportal_SharedClasses.BoolToYN(uctGroupCheck9.Checked)
+            c.SendEmailOnApproval = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkSendEmailOrPush.Checked)
+            c.SendEmailOnPubchangebyDept = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkSCUseDeptsEmail.Checked)
+            c.UsePubChangeFooter = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkUseFooter.Checked)
             c.PubChangeFooter = txtPubChangeFoot.Text
             c.Save(UpdateTypes.Edit)
 
@@ -39,8 +39,8 @@ Partial Public Class frmNewLookSettingsRoster
             strPubchangeTableInsert = strPubchangeTableInsert.Replace(StringTable.GetMessageText(798424), activeuser.Replace("'", "''"))
             strPubchangeTableInsert = strPubchangeTableInsert.Replace(CStr(ResolveResourceText(947896)), StringTable.GetMessageText(16318))
             strPubchangeTableInsert = strPubchangeTableInsert.Replace(CStr(ResolveResourceText(947922)), dataupdate)
-            strPubchangeTableInsert = strPubchangeTableInsert.Replace(CStr(ResolveResourceText(947946)), txtSiteEmail.Text.Replace("'", "''"))
-            strPubchangeTableInsert = strPubchangeTableInsert.Replace(CStr(ResolveResourceText(947986)), txtSiteEmailPush.Text.Replace("'", "''"))
+            strPubchangeTableInsert = strPubchangeTableInsert.Replace(CStr(ResolveResourceText(947946)), ntxtSCSiteEmail.Text.Replace("'", "''"))
+            strPubchangeTableInsert = strPubchangeTableInsert.Replace(CStr(ResolveResourceText(947986)), ntxtSCSiteEmailPush.Text.Replace("'", "''"))
             strPubchangeTableInsert = strPubchangeTableInsert.Replace(StringTable.GetMessageText(948024), datepiece)
             strPubchangeTableInsert = strPubchangeTableInsert.Replace(StringTable.GetMessageText(948052), _comodFiles.Access.UserName.Replace("'", "''"))
 

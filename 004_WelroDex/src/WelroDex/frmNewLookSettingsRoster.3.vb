@@ -35,14 +35,14 @@ Partial Public Class frmNewLookSettingsRoster
             Dim site As cls_WlCustomerSitesList = CType(GetCustomerSitesList(l_strUsername), cls_WlCustomerSitesList)
 
             nchkPubChangesEnabled(False) = modSportal_SharedClasses.YNToBool(CStr(site.EnablePubchange))
-            chkFirstPubAsChange.Checked = modSportal_SharedClasses.YNToBool(CStr(site.TreatFirstPubAsPubchange))
-            chkCompareLveTpl.Checked = _portalSettings.Portal.CompareLveTplOnFirstPub
+            nchkFirstPubasChange.Checked = modSportal_SharedClasses.YNToBool(CStr(site.TreatFirstPubAsPubchange))
+            nchkCompareLveTpl.Checked = _portalSettings.Portal.CompareLveTplOnFirstPub
             nchkRequireConfirm(False) = modSportal_SharedClasses.YNToBool(CStr(site.RequirePubChangeConfirm))
             nchkSendEmailOrPush(False) = modSportal_SharedClasses.YNToBool(CStr(site.SendEmailOnPubchange))
             nchkSCUseDeptsEmail(False) = modSportal_SharedClasses.YNToBool(CStr(site.SendEmailOnPubchangebyDept))
             nchkSCUseDeptsEmail.Visible = _comodFiles.Depts.Use
             nchkUseFooter(False) = modSportal_SharedClasses.YNToBool(CStr(site.UsePubChangeFooter))
-            ntxtPubChangeFoot.Text = CStr(site.PubChangeFooter)
+            txtPubChangeFoot.Text = CStr(site.PubChangeFooter)
 
         Catch
 

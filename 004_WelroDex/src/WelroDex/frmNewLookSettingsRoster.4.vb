@@ -12,8 +12,8 @@ Partial Public Class frmNewLookSettingsRoster
     Private Sub LoadRosterSettingsForm(sender As Object, e As EventArgs)
         ' The overlay stays up for the whole load. It is disposed at End Using, including on the
         ' early Return after Close.
-        Using waitOverlay As New DesignerHelpers.ExternalProvider.WaitingOverlay(Me)
-            nckPubChangesEnabled.Enabled = False
+        Using waitOverlay As New AppSettings.ControlHelpers.WaitingOverlay(Me)
+            nchkPubChangesEnabled.Enabled = False
 
             Dim thisLocationIsPayrollBureau As Boolean = GarviDex.CentralisedPayrollBureau AndAlso GarviDex.ThisLocationIsPayrollBureau
             If Not ReadUserSettingsAPI2_0(Me, Username, _userSettings, _portalSettings, True, thisLocationIsPayrollBureau) Then
@@ -89,8 +89,8 @@ Partial Public Class frmNewLookSettingsRoster
                     ncoCompactColours.Text = StringResources2.StringTable.GetMessageText(270124)
             End Select
 
-            nckEmailTextEMail.Set(False) = LocOpts.Roster.UseEmailText
-            Me.ntbEmailText.Text = LocOpts.Roster.EmailText
+            nckMessage.Checked(False) = LocOpts.Roster.UseEmailText
+            Me.ntbMessage.Text = LocOpts.Roster.EmailText
             nckReadReceipt.Checked = LocOpts.Roster.ReadReceipt
 
             If LocOpts.MyEmailAddress <> "" Then
@@ -121,41 +121,41 @@ Partial Public Class frmNewLookSettingsRoster
             'Get the published roster frequency
             Select Case GlobalSettings.Roster.Publish
                 Case enmRosterPublishOptions.EMAIL
-                    nckPublishRosters.Set(False) = True
+                    nckPublishRosters.Checked(False) = True
                     ncoPublishRosters.Text = StringResources2.StringTable.GetMessageText(813856)
                 Case enmRosterPublishOptions.PORTAL_ONLY
-                    nckPublishRosters.Set(False) = True
+                    nckPublishRosters.Checked(False) = True
                     ncoPublishRosters.Text = StringResources2.StringTable.GetMessageText(813724)
                 Case enmRosterPublishOptions.SMS
-                    nckPublishRosters.Set(False) = True
+                    nckPublishRosters.Checked(False) = True
                     ncoPublishRosters.Text = StringResources2.StringTable.GetMessageText(813736)
                 ' An unknown publish option unticks publishing but still shows the 813856 choice,
                 ' so the combo is never blank.
                 Case Else
-                    nckPublishRosters.Set(False) = False
+                    nckPublishRosters.Checked(False) = False
                     ncoPublishRosters.Text = StringResources2.StringTable.GetMessageText(813856)
             End Select
 
             nckRosterUntilClose.Checked = GlobalSettings.Roster.AllowRosterUntilCloseOrRequired
-            ntbPcntLoading.Value = CDec(GlobalSettings.Roster.PercentageBudgetLoading)
+            nudPcntLoading.Value = CDec(GlobalSettings.Roster.PercentageBudgetLoading)
             ' Zero means the loading is off. Any nonzero percentage ticks the box, and the value
             ' is shown either way.
-            nckPcntLoading.Set(False) = GlobalSettings.Roster.PercentageBudgetLoading <> 0
-            ntbSpreadAmount.Value = CDec(GlobalSettings.Roster.SpreadAmountAcrossBudgets)
-            nckSpreadAmount.Set(False) = GlobalSettings.Roster.SpreadAmountAcrossBudgets <> 0
-            nckMaxSplitMins.Set(False) = GlobalSettings.Roster.EnableAlertForMaxSplitHours
+            nckPcntLoading.Checked(False) = GlobalSettings.Roster.PercentageBudgetLoading <> 0
+            nudSpreadAmount.Value = CDec(GlobalSettings.Roster.SpreadAmountAcrossBudgets)
+            nckSpreadAmount.Checked(False) = GlobalSettings.Roster.SpreadAmountAcrossBudgets <> 0
+            nckMaxSplitMins.Checked(False) = GlobalSettings.Roster.EnableAlertForMaxSplitHours
             Try
-                ntbMaxSplitMins.Value = CDec(GlobalSettings.Roster.MaxSplitMinutes)
+                nudMaxSplitMins.Value = CDec(GlobalSettings.Roster.MaxSplitMinutes)
             Catch ex As Exception
                 ' If the saved minutes cannot be converted to Decimal, 300 is shown instead.
-                ntbMaxSplitMins.Value = 300
+                nudMaxSplitMins.Value = 300
             End Try
 
             nckExtendedNotes.Checked = GlobalSettings.Roster.ExtendNotes
             nckExcludeUnrosteredSalaried.Checked = GlobalSettings.Roster.NoSalaryCost
-            nckSetBudget.Set(False) = GlobalSettings.Roster.EnableBudgetDollarCheck
+            nckSetBudget.Checked(False) = GlobalSettings.Roster.EnableBudgetDollarCheck
             nckBudgetCheckByDepartment.Checked = GlobalSettings.Roster.EnableBudgetDollarCheckByDepartment
-            nckEmailChanges.Set(False) = GlobalSettings.Roster.EmailOnRosterChanges
+            nckEmailChanges.Checked(False) = GlobalSettings.Roster.EmailOnRosterChanges
             ntbEmailChanges.Text = GlobalSettings.Roster.RosterChangeEmails
             If Depts.Use Then
                 nckNotesPerDept.Checked = GlobalSettings.Roster.SepNotesByDept
@@ -165,7 +165,7 @@ Partial Public Class frmNewLookSettingsRoster
                 nckNotesPerDept.Visible = False
             End If
 
-            nckRotations.Set(False) = SiteSettings.RotatingRosters.Use
+            nckRotations.Checked(False) = SiteSettings.RotatingRosters.Use
             Try
                 ndtRotations.Value = SiteSettings.RotatingRosters.StartDate
             Catch ex As Exception
@@ -180,13 +180,13 @@ Partial Public Class frmNewLookSettingsRoster
                 ndtRotations.Value = StartWeekday
             End Try
             Try
-                ntbRotationsWeekCount.Value = CDec(SiteSettings.RotatingRosters.WeekCount)
+                nudRotations.Value = CDec(SiteSettings.RotatingRosters.WeekCount)
             Catch ex As Exception
                 ' An unreadable week count shows 1.
-                ntbRotationsWeekCount.Value = 1
+                nudRotations.Value = 1
             End Try
 
-            nckLeaveTemplate.Set(False) = SiteSettings.LeaveTemplate.Use
+            nckLeaveTemplate.Checked(False) = SiteSettings.LeaveTemplate.Use
             Try
                 ndtLeaveBegin.Value = SiteSettings.LeaveTemplate.StartDate
             Catch ex As Exception
@@ -199,17 +199,17 @@ Partial Public Class frmNewLookSettingsRoster
                 ndtLeaveBegin.Value = LeaveWeekday
             End Try
             Try
-                ntbWeekCount.Value = CDec(SiteSettings.LeaveTemplate.WeekCount)
+                nudLeaveRotations.Value = CDec(SiteSettings.LeaveTemplate.WeekCount)
             Catch ex As Exception
-                ntbWeekCount.Value = 1
+                nudLeaveRotations.Value = 1
             End Try
 
             ncoBreaks.Items.Clear()
             ncoBreaks.Items.AddRange(New Object() {StringResources2.StringTable.GetMessageText(950202), StringResources2.StringTable.GetMessageText(950248), StringResources2.StringTable.GetMessageText(950308)})
 
             nckPrintDailyNotes.Checked = GlobalSettings.Roster.UseDailyNotes
-            nckDayByDay.Set(False) = GlobalSettings.Roster.PrintRosterByDay
-            nchkAllowDailyNote.Set(False) = GlobalSettings.Roster.AllowDailyNote
+            nckDayByDay.Checked(False) = GlobalSettings.Roster.PrintRosterByDay
+            nchkAllowDailyNote.Checked(False) = GlobalSettings.Roster.AllowDailyNote
             nckDetailed.Checked = GlobalSettings.Roster.DayByDayDetailed
 
             ' These four options depend on rostering by department or on departments being used,
@@ -237,7 +237,7 @@ Partial Public Class frmNewLookSettingsRoster
             End If
 
             nckDailyStaffCount.Checked = GlobalSettings.Roster.PrintDailyCount
-            nckAlwaysAllStaff.Checked = GlobalSettings.Roster.AlwaysPrintAllStaff
+            nckPrintAllStaff.Checked = GlobalSettings.Roster.AlwaysPrintAllStaff
             nckNoPrintUnassigned.Checked = GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster
 
             Dim BreakPrint As enmBreakPrinting = GlobalSettings.Roster.BreakPrint
@@ -294,25 +294,25 @@ Partial Public Class frmNewLookSettingsRoster
                     ncoSorting.Text = StringResources2.StringTable.GetMessageText(245464)
             End Select
 
-            nckCustomHeader.Set(False) = GlobalSettings.Roster.CustomHeader
+            nckCustomHeader.Checked(False) = GlobalSettings.Roster.CustomHeader
             ntbCustomHeader.Text = GlobalSettings.Roster.CustomHeaderText
-            nckTextAtBottom.Set(False) = GlobalSettings.Roster.PrintTextAtBottom
-            Me.ntbBottomText.Text = GlobalSettings.Roster.TextToPrintAtBottom
-            nckCustomFooterByEmp.Set(False) = GlobalSettings.Roster.EnableRosterByEmployeeFooter
-            Me.ntbFooterByEmp.Text = GlobalSettings.Roster.RosterByEmployeeFooterText
+            nckCustomFooter.Checked(False) = GlobalSettings.Roster.PrintTextAtBottom
+            Me.ntbCustomFooter.Text = GlobalSettings.Roster.TextToPrintAtBottom
+            nckCustomFooterByEmp.Checked(False) = GlobalSettings.Roster.EnableRosterByEmployeeFooter
+            Me.ntbCustomFooterByEmp.Text = GlobalSettings.Roster.RosterByEmployeeFooterText
             nckOnlyPrintDaysWithShifts.Checked = GlobalSettings.Roster.OnlyPrintDaysWithShifts
-            nckRePublishOptional.Checked = RosterRepublishOptional(Username)
+            nlchkRePublishOptional.Checked = RosterRepublishOptional(Username)
             ' The checkbox is inverted: ticked means the live roster is used, not the published
             ' one.
-            nckUseLiveRosterOnPortal.Checked = Not ReadUsingPublishedFlag(Username)
+            nlchkUseLiveRosterOnPortal.Checked = Not ReadUsingPublishedFlag(Username)
 
             'Get the "always check unassigned shifts when editing" option
-            nckWarnUnassigned.Checked = UserSettings.Roster.CheckUnassignedShifts
+            nckWarnUnassignedShift.Checked = UserSettings.Roster.CheckUnassignedShifts
 
             ' The default public-holiday role options are only filled under an attached debugger.
             ' Otherwise the checkbox is hidden and the combo is left empty.
             If Debugger.IsAttached Then
-                nckEnableDefaultRoleForPH.Set(False) = UserSettings.Roster.EnableDefaultPHRole.Set
+                nckEnableDefaultRoleForPH.Checked(False) = UserSettings.Roster.EnableDefaultPHRole.Set
 
                 'Check the Default PH Role combo
                 ncbDefaultPHRole.Items.Clear()
@@ -320,7 +320,7 @@ Partial Public Class frmNewLookSettingsRoster
                 ncbDefaultPHRole.Items.Add("")
                 ' Roles come from the pay group current at Now, so the list can differ from one
                 ' day to the next.
-                Dim Payroll = CType(Groups.GetCurrentGroup(Now), clGroups.clPayGroup)
+                Dim Payroll = CType(Groups.GetPayGroupAt(Now), clGroups.clPayGroup)
                 Dim RoleIndex As Integer
                 Dim RoleIndexMax As Integer
                 RoleIndexMax = Payroll.Roles.Count - 1

@@ -127,7 +127,7 @@ Partial Class frmNewLookSettingsRoster
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Sub SetMainSplitter(target As Object, value As Object)
-        DirectCast(target, frmNewLookSettingsRoster).nssMain = DirectCast(value, NewLookControls.MainSplitContainer)
+        DirectCast(target, frmNewLookSettingsRoster).nssMain = DirectCast(value, ClientControls.ButtonListPanel)
     End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
@@ -641,6 +641,102 @@ Partial Class frmNewLookSettingsRoster
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetRosterUntilCloseCheck(target As Object) As Object
         Return DirectCast(target, frmNewLookSettingsRoster).nckRosterUntilClose
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function ConvertToString(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.ConvertToString(a)
+    End Function
+
+    Friend Shared Function GetComboText(ByVal target As Object) As Object
+        Return Global.WelroDex.frmSMSSend.GetComboText(target)
+    End Function
+
+    Friend Shared Function GetTextBoxText(ByVal target As Object) As Object
+        Return Global.WelroDex.frmSMSSend.GetTextBoxText(target)
+    End Function
+
+    Friend Shared Function GetAllDeptShiftsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckAllDeptShifts
+    End Function
+
+    Friend Shared Function GetBreaksCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ncoBreaks
+    End Function
+
+    Friend Shared Function GetBreaksInsteadOfDeptsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckBreaksInsteadOfDepts
+    End Function
+
+    Friend Shared Function GetCheckBoxChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
+
+    Friend Shared Function GetCompactNamesCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckCompactNames
+    End Function
+
+    Friend Shared Function GetCompareLveTplCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nchkCompareLveTpl
+    End Function
+
+    Friend Shared Function GetCustomFooterBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ntbCustomFooter
+    End Function
+
+    Friend Shared Function GetCustomFooterByEmpBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ntbCustomFooterByEmp
+    End Function
+
+    Friend Shared Function GetDefaultPhRole(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ncbDefaultPHRole
+    End Function
+
+    Friend Shared Function GetDeptsAlphaCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckDeptsAlpha
+    End Function
+
+    Friend Shared Function GetDetailedCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckDetailed
+    End Function
+
+    Friend Shared Function GetExcludeUnrosteredSalariedCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckExcludeUnrosteredSalaried
+    End Function
+
+    Friend Shared Function GetNoPrintUnassignedCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckNoPrintUnassigned
+    End Function
+
+    Friend Shared Function GetNotesPerDeptCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckNotesPerDept
+    End Function
+
+    Friend Shared Function GetOnlyPrintDaysWithShiftsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckOnlyPrintDaysWithShifts
+    End Function
+
+    Friend Shared Function GetOnlyStartAndEndCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckOnlyStartAndEnd
+    End Function
+
+    Friend Shared Function GetPrintTotalHoursCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckPrintTotalHours
+    End Function
+
+    Friend Shared Function GetRotationsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nckRotations
+    End Function
+
+    Friend Shared Function GetSortingCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ncoSorting
     End Function
 End Class
 End Namespace

@@ -41,7 +41,7 @@ Partial Public Class frmNewLookSettingsRoster
     Friend WithEvents nbtCancel As NewButton
     Friend WithEvents ncoPublishRosters As NewCombo
     Friend WithEvents nckPublishRosters As NewGroupCheck
-    Friend WithEvents nssMain As NewLookControls.MainSplitContainer
+    Friend WithEvents nssMain As ClientControls.ButtonListPanel
     Friend WithEvents nlpPublishing As System.Windows.Forms.Panel
     Friend WithEvents nlpOther As System.Windows.Forms.Panel
     Friend WithEvents nckMessage As NewGroupCheck

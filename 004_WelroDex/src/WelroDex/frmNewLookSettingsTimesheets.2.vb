@@ -265,7 +265,7 @@ Partial Public Class frmNewLookSettingsTimesheets
 
         ' This runs for both the bureau and non-bureau paths, after all visibility and captions
         ' have been set.
-        nssMain.LoadItems(items)
+        nssMain.SetItems(items)
         LoadPayOptionChecks()
     End Sub
 

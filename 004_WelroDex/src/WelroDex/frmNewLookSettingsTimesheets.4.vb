@@ -6,7 +6,7 @@ Namespace WelroDex
 
             ' Weekday counted from Monday gives 1 to 7, so subtracting 1 gives Monday = 0 to match
             ' StartingWeekDayIndex. WeekdayName below adds the 1 back.
-            If Weekday(ndtFirstTimesheet.Date, FirstDayOfWeek.Monday) - 1 <> _comodFiles.GarviDex.StartingWeekDayIndex Then
+            If Weekday(ndtFirstTimesheet.Value.Date, FirstDayOfWeek.Monday) - 1 <> _comodFiles.GarviDex.StartingWeekDayIndex Then
                 ndtFirstTimesheet.Focus()
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Timesheet first day does not match day selected in Payroll Settings. Must start on " & WeekdayName(_comodFiles.GarviDex.StartingWeekDayIndex + 1, False, FirstDayOfWeek.Monday) & ".", MsgBoxStyle.Exclamation, Nothing)
                 Exit Sub
@@ -17,7 +17,7 @@ Namespace WelroDex
                 ' Formatting and converting back drops the time of day, so only calendar dates are
                 ' compared. The conversion reads the text in the current culture, which must
                 ' accept day-first dates.
-                Dim theEndDate As Date = Format(ndtFirstTimesheet.Date, "dd/MM/yyyy")
+                Dim theEndDate As Date = Format(ndtFirstTimesheet.Value.Date, "dd/MM/yyyy")
                 Dim theDate As Date = Format(_comodFiles.GarviDex.CentralisedPayrollStartDate, "dd/MM/yyyy")
                 If theDate > theEndDate Then
                     ndtFirstTimesheet.Focus()
@@ -54,7 +54,7 @@ Namespace WelroDex
             End If
 
             Using waiting As New AppSettings.ControlHelpers.WaitingOverlay(Me)
-                _comodFiles.SiteSettings.StartDateOfFirstTimesheet = CDate(Format(ndtFirstTimesheet.Date, ""))
+                _comodFiles.SiteSettings.StartDateOfFirstTimesheet = CDate(Format(ndtFirstTimesheet.Value.Date, ""))
 
                 Dim q As clSiteSettings.clDefaultPay
                 q = _comodFiles.SiteSettings.TCP.DefaultPays

@@ -198,7 +198,7 @@ Partial Class frmNewLookSettingsTimesheets
         'ntbFilePath
         '
         Me.ntbFilePath.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.ntbFilePath.ButtonImage = Nothing
+        Me.ntbFilePath.EditMaskActual = Nothing
         Me.ntbFilePath.EnableScrollBar = False
         Me.ntbFilePath.Font = New System.Drawing.Font(StringTable.StringTable.GetMessageText(35298), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.ntbFilePath.HintText = ""
@@ -262,7 +262,7 @@ Partial Class frmNewLookSettingsTimesheets
         Me.nbtFile.InvertBorder = False
         Me.nbtFile.Location = New System.Drawing.Point(30, 35)
         Me.nbtFile.Name = CStr(GetLookupValue(951326))
-        Me.nbtFile.OverrideColours = False
+        Me.nbtFile.OverrideButtonColours = False
         Me.nbtFile.OverrideInactiveTextColour = System.Drawing.Color.Transparent
         Me.nbtFile.Size = New System.Drawing.Size(79, 33)
         Me.nbtFile.Style = NewButton.NewButtonStyle.NORMAL
@@ -303,8 +303,8 @@ Partial Class frmNewLookSettingsTimesheets
         '
         'ndtFirstTimesheet
         '
-        Me.ndtFirstTimesheet.AllowNull = False
-        Me.ndtFirstTimesheet.DropDownCalendar = True
+        Me.ndtFirstTimesheet.AllowBlank = False
+        Me.ndtFirstTimesheet.AutoSize = True
         Me.ndtFirstTimesheet.FirstDayOfWeek = 7
         Me.ndtFirstTimesheet.Font = New System.Drawing.Font(CStr(GetLookupValue(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.ndtFirstTimesheet.Format = System.Windows.Forms.DateTimePickerFormat.Short
@@ -389,19 +389,19 @@ Partial Class frmNewLookSettingsTimesheets
         '
         'ncoAdjust
         '
-        Me.ncoAdjust.AllowTyping = False
+        Me.ncoAdjust.CheckBoxes = False
         Me.ncoAdjust.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ncoAdjust.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.ncoAdjust.Font = New System.Drawing.Font(CStr(GetLookupValue(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.ncoAdjust.Highlight = False
-        Me.ncoAdjust.IgnoreCase = False
-        Me.ncoAdjust.IncrementalSearch = True
+        Me.ncoAdjust.ForceAtLeastOneCheck = False
+        Me.ncoAdjust.FormattingEnabled = True
         Me.ncoAdjust.InvertBorder = False
-        Me.ncoAdjust.IsRequired = False
+        Me.ncoAdjust.ForceRounded = False
         Me.ncoAdjust.Items.AddRange(New Object() {GetLookupValue(50742), GetLookupValue(189856), GetLookupValue(221934), GetLookupValue(221942), GetLookupValue(221950)})
         Me.ncoAdjust.Location = New System.Drawing.Point(228, 4)
         Me.ncoAdjust.Name = CStr(GetLookupValue(952236))
-        Me.ncoAdjust.Rounding = 0
+        Me.ncoAdjust.PopupThreshold = 0
         Me.ncoAdjust.Size = New System.Drawing.Size(75, 30)
         Me.ncoAdjust.Style = NewCombo.NewComboStyle.NORMAL
         Me.ncoAdjust.TabIndex = 7
@@ -809,15 +809,15 @@ Partial Class frmNewLookSettingsTimesheets
         Me.nssMain.SetGapSize(3)
         Me.nssMain.SetButtonWidthValue(130)
         Me.nssMain.Font = New System.Drawing.Font(StringTable.StringTable.GetMessageText(213860), 9.749999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.nssMain.ImageList = Nothing
+        Me.nssMain.SetSearchText(Nothing)
         Me.nssMain.Items = CType(resources.GetObject(CStr(GetLookupValue(856690))), System.Collections.Generic.List(Of String))
         Me.nssMain.Location = New System.Drawing.Point(16, 95)
         Me.nssMain.Margin = New System.Windows.Forms.Padding(4)
         Me.nssMain.MaximumSize = New System.Drawing.Size(3840, 40)
         Me.nssMain.MinimumSize = New System.Drawing.Size(375, 40)
         Me.nssMain.Name = CStr(GetLookupValue(856720))
-        Me.nssMain.NormalFontSize = 9.749999!
-        Me.nssMain.NormalWidth = 130
+        Me.nssMain.SetFontSize(9.749999!)
+        Me.nssMain.SetButtonWidth(130)
         Me.nssMain.SelectedIndex = 0
         Me.nssMain.Size = New System.Drawing.Size(1001, 40)
         Me.nssMain.TabIndex = 198
@@ -832,7 +832,7 @@ Partial Class frmNewLookSettingsTimesheets
         Me.nbtDone.InvertBorder = True
         Me.nbtDone.Location = New System.Drawing.Point(882, 671)
         Me.nbtDone.Name = CStr(GetLookupValue(634210))
-        Me.nbtDone.OverrideColours = False
+        Me.nbtDone.OverrideButtonColours = False
         Me.nbtDone.OverrideInactiveTextColour = System.Drawing.Color.Transparent
         Me.nbtDone.Size = New System.Drawing.Size(115, 33)
         Me.nbtDone.Style = NewButton.NewButtonStyle.NORMAL
@@ -851,7 +851,7 @@ Partial Class frmNewLookSettingsTimesheets
         Me.nbtCancel.InvertBorder = True
         Me.nbtCancel.Location = New System.Drawing.Point(752, 671)
         Me.nbtCancel.Name = CStr(GetLookupValue(634660))
-        Me.nbtCancel.OverrideColours = False
+        Me.nbtCancel.OverrideButtonColours = False
         Me.nbtCancel.OverrideInactiveTextColour = System.Drawing.Color.Transparent
         Me.nbtCancel.Size = New System.Drawing.Size(115, 33)
         Me.nbtCancel.Style = NewButton.NewButtonStyle.CANCEL
@@ -864,17 +864,17 @@ Partial Class frmNewLookSettingsTimesheets
         '
         Me.NewTitleBar1.BackColor = GetFormBackColour()
         Me.NewTitleBar1.ButtonHoverBackground = System.Drawing.Color.FromArgb(CType(CType(63, Byte), Integer), CType(CType(63, Byte), Integer), CType(CType(65, Byte), Integer))
-        Me.NewTitleBar1.ButtonPressedBackground = GetHighlightColour()
+        Me.NewTitleBar1.ControlBoxImageColor = GetHighlightColour()
         Me.NewTitleBar1.Dock = System.Windows.Forms.DockStyle.Top
         Me.NewTitleBar1.HighlightColor = GetHighlightColour()
-        Me.NewTitleBar1.HoverEffect = True
+        Me.NewTitleBar1.HighlightOnClick = True
         Me.NewTitleBar1.Icon = CType(resources.GetObject(CStr(GetLookupValue(443266))), System.Drawing.Image)
         Me.NewTitleBar1.IconStyle = NewTitleBar.ICON_STYLE.FarLeft
         Me.NewTitleBar1.IconVisible = NewTitleBar.ICON_VISIBLE.No
         Me.NewTitleBar1.Location = New System.Drawing.Point(3, 3)
         Me.NewTitleBar1.Name = StringTable.StringTable.GetMessageText(443304)
         Me.NewTitleBar1.Resizable = False
-        Me.NewTitleBar1.ShowCloseButton = True
+        Me.NewTitleBar1.RoundedCorners = True
         Me.NewTitleBar1.Size = New System.Drawing.Size(1018, 96)
         Me.NewTitleBar1.TabIndex = 65
         Me.NewTitleBar1.Text = StringTable.StringTable.GetMessageText(953624)

@@ -38,5 +38,44 @@ Partial Public Class frmNewLookSettingsTimesheets
     'Required by the Windows Form Designer
     Private _components As System.ComponentModel.IContainer
 
+    Friend Shared Function GetLookupValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Function GetNbtFile(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nbtFile
+    End Function
+
+    Friend Shared Function GetNckListPaidTimes(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nckListPaidTimes
+    End Function
+
+    Friend Shared Function GetNckShowDollarFigures(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nckShowDollarFigures
+    End Function
+
+    Friend Shared Function GetNlbFile(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nlbFile
+    End Function
+
+    Friend Shared Function GetNraDB(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nraDB
+    End Function
+
+    Friend Shared Function GetNraEmail(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nraEmail
+    End Function
+
+    Friend Shared Function GetNraFile(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nraFile
+    End Function
+
+    Friend Shared Function GetNraHeadOffice(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsTimesheets).nraHeadOffice
+    End Function
 End Class
 End Namespace

@@ -29,17 +29,17 @@ Partial Public Class frmNewLookStaffEdit_API
         End If
 
         CurrTax = StaffDetailToChange.Taxation
-        CurrTax.TFN = txtTaxFileNum.Text.Replace("-", "")
+        CurrTax.TFN = txtTFN.Text.Replace("-", "")
         ' The index is cast straight to the enum, so the combo order must match EmploymentBasis.
-        CurrTax.Basis = CType(cboBasis.SelectedIndex, EmploymentBasis)
+        CurrTax.Basis = CType(cboEmploymentBasis.SelectedIndex, EmploymentBasis)
 
-        If grpTaxNotApplied.Checked Then
-            CurrTax.TFNStatus = CType(CInt(cboTFNStatus.SelectedValue), TFNStatus)
+        If chkNoTFN.Checked Then
+            CurrTax.TFNStatus = CType(CInt(cboNoTFNReason.SelectedValue), TFNStatus)
         Else
             CurrTax.TFNStatus = TFNStatus.Provided
         End If
 
-        CurrTax.TFNStatusAdvisedOn = CDate(dtpTaxNoAdvised.Value)
+        CurrTax.TFNStatusAdvisedOn = CDate(dtpNoTFNAdvised.Value)
 
         CurrTax.PAYGClass = CType(CInt(cboPaygClass.SelectedValue), PAYGClassification)
 
@@ -47,24 +47,24 @@ Partial Public Class frmNewLookStaffEdit_API
 
         CurrTax.ForeignResident = chkForeignResident.Checked
 
-        CurrTax.HasLoan = chkStudyLoan.Checked
+        CurrTax.HasLoan = chkATOLoan.Checked
 
-        If grpExtraWithholding.Checked Then
+        If chkWithholdExtra.Checked Then
             ' Dollars to cents, e.g. 12.50 becomes 1250.
-            CurrTax.ExtraWithholdingCentsPerPay = CInt(updExtraWithholding.Value * 100)
+            CurrTax.ExtraWithholdingCentsPerPay = CInt(updWithholdExtra.Value * 100)
         Else
             CurrTax.ExtraWithholdingCentsPerPay = 0
         End If
 
-        CurrTax.TaxOffset = CInt(updTaxOffset.Value)
+        CurrTax.TaxOffset = CInt(updOffset.Value)
 
-        If grpTaxOffset.Checked AndAlso grpPensioner.Checked Then
+        If chkTaxOffset.Checked AndAlso chkPensioner.Checked Then
             CurrTax.PensionerStatus = CType(CInt(cboPensioner.SelectedValue), PensionerStatus)
         Else
             CurrTax.PensionerStatus = PensionerStatus.Not_a_pensioner
         End If
 
-        If grpMedicare.Checked Then
+        If chkMedicare.Checked Then
             If chkMedicareIncrease.Checked Then
                 ' 100, 125 and 150 are the percent times 100; any other index leaves the previous
                 ' value.
@@ -80,12 +80,12 @@ Partial Public Class frmNewLookStaffEdit_API
                 CurrTax.MedicarePcntTimes100 = 0
             End If
 
-            If grpMedicareVariation.Checked Then
-                CurrTax.MedicareVariation = CType(CInt(cboMedicare.SelectedValue), MedicareLevyVariation)
-                CurrTax.HasSpouse = chkSpouse.Checked
+            If chkMedicareVariation.Checked Then
+                CurrTax.MedicareVariation = CType(CInt(cboMedicareVariation.SelectedValue), MedicareLevyVariation)
+                CurrTax.HasSpouse = chkHasSpouse.Checked
                 CurrTax.WklyIncomeWithSpouseCents =
                     CInt(updWeeklyIncome.Value * 100)
-                CurrTax.DependentChildren = CInt(updChildRebate.Value)
+                CurrTax.DependentChildren = CInt(updDependentChildren.Value)
             Else
                 ' Clearing these keeps stale variation details from being saved once the group is
                 ' switched off.
@@ -110,30 +110,30 @@ Partial Public Class frmNewLookStaffEdit_API
         End If
 
         With StaffDetailToChange.SuperFunds(0)
-            .ABN = txtABN.Text.Replace("-", "")
+            .ABN = txtFundABN.Text.Replace("-", "")
             .Name = txtFundName.Text.Trim()
-            .Address.Line1 = txtPostalAdd1.Text.Trim()
-            .Address.Line2 = txtPostalAdd2.Text.Trim()
-            .Address.Suburb = txtPostalSuburb.Text.Trim()
-            .Address.State = CType(CInt(cboPostalState.SelectedValue), State)
-            .Address.Postcode = txtPostalPostcode.Text.Trim()
+            .Address.Line1 = txtFundAddressLine1.Text.Trim()
+            .Address.Line2 = txtFundAddressLine2.Text.Trim()
+            .Address.Suburb = txtFundSuburb.Text.Trim()
+            .Address.State = CType(CInt(cboFundState.SelectedValue), State)
+            .Address.Postcode = txtFundPostcode.Text.Trim()
             .Phone = txtFundPhone.Text.Trim()
             .IsSMSF = chkSMSF.Checked
-            .USIorESA = txtNumber.Text.Trim()
-            .AccountName = txtAccountName.Text.Trim()
+            .USIorESA = txtFundUSIorESA.Text.Trim()
+            .AccountName = txtFundAccountName.Text.Trim()
             .MemberNo = txtMemberNo.Text.Trim()
             .SMSF_BSB = txtFundBSB.Text.Replace("-", "")
-            .SMSF_AccountNo = txtSMSFFundAcctNo.Text.Replace("-", "")
+            .SMSF_AccountNo = txtFundAccountNo.Text.Replace("-", "")
         End With
 
         ' Bank Accounts
         CurrPayDetail = StaffDetailToChange.Payment
-        CurrPayDetail.PortionIsPercent = rdoSplitPaybyPct.Checked
+        CurrPayDetail.PortionIsPercent = chkSplitByPercent.Checked
         ' The list is rebuilt from the screen on every save, so accounts no longer shown are
         ' dropped.
         CurrPayDetail.BankAccounts = New List(Of BankAccount)
 
-        Max = CInt(If(grpSplitPay.Checked, updSplit.Value, 0))
+        Max = CInt(If(chkSplit.Checked, updSplit.Value, 0))
         ' Runs updSplit.Value + 1 times when splitting, so a split of 2 builds accounts 0, 1 and
         ' 2; without a split only account 0 is saved.
         For Counter = 0 To Max
@@ -144,23 +144,23 @@ Partial Public Class frmNewLookStaffEdit_API
             ' a pnlBankAccount_N panel with its named controls must exist for every N up to
             ' updSplit.Value.
             txtAcctNm = CType(If(Counter = 0, txtAccountName_0,
-                                 pnlPaymentDetails.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("txtAccountName_",
+                                 nlpPayment.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("txtAccountName_",
                                                                                                                        CStr(Counter)))), NewTextBox)
             BankAcc.Name = txtAcctNm.Text.Trim()
             txtAcctNm = CType(If(Counter = 0, txtBSB_0,
-                                 pnlPaymentDetails.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("txtBSB_",
+                                 nlpPayment.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("txtBSB_",
                                                                                                                        CStr(Counter)))), NewTextBox)
             BankAcc.BSB = txtAcctNm.Text.Replace("-", "")
             txtAcctNm = CType(If(Counter = 0, txtAccountNo_0,
-                                 pnlPaymentDetails.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("txtAccountNo_",
+                                 nlpPayment.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("txtAccountNo_",
                                                                                                                        CStr(Counter)))), NewTextBox)
             BankAcc.Number = txtAcctNm.Text.Replace("-", "")
             ' The last account (Counter = updSplit.Value) never gets PortionTimes100 set and keeps
             ' what New BankAccount() gave it.
-            If grpSplitPay.Checked AndAlso updSplit.Value > Counter Then
+            If chkSplit.Checked AndAlso updSplit.Value > Counter Then
                 numSplit =
-                    CType(If(Counter = 0, numSplit_0,
-                             pnlPaymentDetails.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("numSplit_",
+                    CType(If(Counter = 0, updSplit_0,
+                             nlpPayment.Controls("pnlBankAccount_" & CStr(Counter)).Controls(String.Concat("numSplit_",
                                                                                                                    CStr(Counter)))), NewNumericUpDown)
                 ' Stored times 100, e.g. 33.5 becomes 3350; whether that is a percent or an amount
                 ' follows PortionIsPercent.

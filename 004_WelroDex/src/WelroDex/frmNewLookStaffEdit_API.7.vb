@@ -35,8 +35,8 @@ Partial Public Class frmNewLookStaffEdit_API
 
     'pay group
     If GetNewComboSelectedIndex(ncoPayGroup) = -1 Then
-      CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(40184))
-      Dialogs2.Dialogs2.ShowMessage(Me, StringResources2.StringTable.GetMessageText(420946), MsgBoxStyle.OkOnly, Nothing)
+      CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(40184))
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringResources2.StringTable.GetMessageText(420946), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(ncoPayGroup)
       Return False
     End If
@@ -66,7 +66,7 @@ Partial Public Class frmNewLookStaffEdit_API
                   IsObjectEqual(GetGridCell4(GetQualificationsGrid2(Me), iRow, 3), New Date, False)) OrElse
                   CType(GetQualificationsGrid2(Me), C1.Win.C1FlexGrid.C1FlexGridBase)(iRow, 3) Is DBNull.Value Then
                 scrMain(True) = StringResources2.StringTable.GetMessageText(378648)
-                Dialogs2.Dialogs2.ShowMessage(Me, StringResources2.StringTable.GetMessageText(378980) & _comodFiles.Qualification(iQual).Name & CStr(GetItemByIndex(421046)), MsgBoxStyle.OkOnly, Nothing)
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringResources2.StringTable.GetMessageText(378980) & _comodFiles.Qualification(iQual).Name & CStr(GetItemByIndex(421046)), MsgBoxStyle.OkOnly, Nothing)
                 CType(GetQualificationsGrid2(Me), C1.Win.C1FlexGrid.C1FlexGridBase).Select(iRow, 0)
                 Return False
               End If
@@ -101,8 +101,8 @@ Partial Public Class frmNewLookStaffEdit_API
         ' Monday-based index from 0 to 6. For example, Wednesday gives 3 - 1 = 2. The message adds
         ' the 1 back for GetWeekdayName.
         If GetWeekday2(dTemplateStart, FirstDayOfWeek.Monday) - 1 <> _comodFiles.GarviDex.StartingWeekDayIndex Then
-          CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(78944))
-          Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(421152)) & CStr(GetWeekdayName(_comodFiles.GarviDex.StartingWeekDayIndex + 1, False, FirstDayOfWeek.Monday)) & CStr(GetItemByIndex(17374)), MsgBoxStyle.OkOnly, Nothing)
+          CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(78944))
+          MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(421152)) & CStr(GetWeekdayName(_comodFiles.GarviDex.StartingWeekDayIndex + 1, False, FirstDayOfWeek.Monday)) & CStr(GetItemByIndex(17374)), MsgBoxStyle.OkOnly, Nothing)
           SelectControl(GetTemplateFromPicker(Me))
           Return False
         End If
@@ -117,8 +117,8 @@ Partial Public Class frmNewLookStaffEdit_API
             dFirstTs = dFirstTs.AddDays(14)
           Loop
           If CompareDates3(dFirstTs, dTemplateStart) <> 0 Then
-            CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = StringResources2.StringTable.GetMessageText(78944)
-            Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(421236)), MsgBoxStyle.OkOnly, Nothing)
+            CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = StringResources2.StringTable.GetMessageText(78944)
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(421236)), MsgBoxStyle.OkOnly, Nothing)
             CType(GetTemplateFromPicker(Me), Control).Select()
             Return False
           End If
@@ -131,7 +131,7 @@ Partial Public Class frmNewLookStaffEdit_API
       Try
         dDOB = TextToDate(GetDateValue(ndtDOB))
       Catch exDob As Exception
-        Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(421578)), MsgBoxStyle.Exclamation, Nothing)
+        MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(421578)), MsgBoxStyle.Exclamation, Nothing)
         FocusControl3(GetDobDate(Me))
         Return False
       End Try
@@ -139,7 +139,7 @@ Partial Public Class frmNewLookStaffEdit_API
       ' The birth date must be earlier than exactly one day before now, so today and any future
       ' date are rejected.
       If dDOB >= GetNow().AddDays(-1) Then
-        Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(421578)), MsgBoxStyle.Exclamation, Nothing)
+        MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(421578)), MsgBoxStyle.Exclamation, Nothing)
         CType(GetDobDate(Me), Control).Focus()
         Return False
       End If
@@ -166,7 +166,7 @@ Partial Public Class frmNewLookStaffEdit_API
       If iPayLevelIndex <> -1 Then
         ' Age-based pay levels need a birth date.
         If _comodFiles.PayLevels(iPayLevelIndex).IsAgeBased Then
-          Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(421428)), MsgBoxStyle.OkOnly, Nothing)
+          MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(421428)), MsgBoxStyle.OkOnly, Nothing)
           CType(GetDobDate(Me), Control).Focus()
           Return False
         End If
@@ -179,7 +179,7 @@ Partial Public Class frmNewLookStaffEdit_API
         If RosterRules2.StaffRosterHelpers.UsesLocations() AndAlso CType(GetLocationsListView2(Me), NewListView).CheckedItems().Count = 0 Then
           ' This is a question, not a hard stop. Yes returns the user to the locations list, and
           ' No lets the save go on with no locations.
-          If Dialogs2.Dialogs2.ShowMessage(Me, StringResources2.StringTable.GetMessageText(970842), MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
+          If MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringResources2.StringTable.GetMessageText(970842), MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
             scrMain(True) = CStr(GetItemByIndex(419304))
             FocusControl3(GetLocationsListView2(Me))
             Return False
@@ -190,7 +190,7 @@ Partial Public Class frmNewLookStaffEdit_API
 
     'email for onboarding
     If mbOnboarding AndAlso CompareStrings20(GetNewTextBoxText(ntbEmail), "", False) = 0 Then
-      Dialogs2.Dialogs2.ShowMessage(Me, StringResources2.StringTable.GetMessageText(422112), MsgBoxStyle.OkOnly, Nothing)
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringResources2.StringTable.GetMessageText(422112), MsgBoxStyle.OkOnly, Nothing)
       FocusNewTextBox(GetNewEmailTextBox(Me))
       Return False
     End If
@@ -198,7 +198,7 @@ Partial Public Class frmNewLookStaffEdit_API
     'pay level auto adjust
     If CompareStrings20(CType(ReadPayLevelAutoAdjust(Me), NewCombo).Text, GetItemByIndex(422186), False) <> 0 AndAlso
         CompareStrings20(CType(GetPayLevelAutoAdjustPicker(Me), NewuctDate).Value, "", False) = 0 Then
-      CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(40184))
+      CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(40184))
       ShowMessage(Me, ConcatThreeStrings8(StringResources2.StringTable.GetMessageText(422206), GetComboText(cboPayLevelAutoAdjust), StringResources2.StringTable.GetMessageText(422268)), GetItemByIndex(422458), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
       FocusControl3(ndtPayLevelAutoAdjust)
       Return False
@@ -206,8 +206,8 @@ Partial Public Class frmNewLookStaffEdit_API
 
     'limit hours
     If CType(GetLimitHoursCheckBox(Me), uctGroupCheck)(False) AndAlso CompareDecimals2(nudLimitHours.Value, 0D) = 0 Then
-      CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(969256))
-      Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(422492)), MsgBoxStyle.OkOnly, Nothing)
+      CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(969256))
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(422492)), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(GetLimitHoursNumeric(Me))
       Return False
     End If
@@ -215,7 +215,7 @@ Partial Public Class frmNewLookStaffEdit_API
     'minimum hours
     If CType(GetMinHoursCheckBox(Me), uctGroupCheck)(False) AndAlso CompareDecimals2(CType(ReadMinHoursUpDown(Me), NumericUpDown).Value, 0D) = 0 Then
       scrMain(True) = StringResources2.StringTable.GetMessageText(969256)
-      Dialogs2.Dialogs2.ShowMessage(Me, StringResources2.StringTable.GetMessageText(422638), MsgBoxStyle.OkOnly, Nothing)
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringResources2.StringTable.GetMessageText(422638), MsgBoxStyle.OkOnly, Nothing)
       nudMinHours.Focus()
       Return False
     End If
@@ -225,7 +225,7 @@ Partial Public Class frmNewLookStaffEdit_API
         CType(GetOverrideLimitHoursValueCheckBox(Me), uctGroupCheck)(False) AndAlso
         CompareDecimals2(GetNumericValue2(GetOverrideLimitHoursValueNumeric(Me)), 0D) = 0 Then
       scrMain(True) = CStr(GetItemByIndex(354794))
-      Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(422492)), MsgBoxStyle.OkOnly, Nothing)
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(422492)), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(GetOverrideLimitHoursValueNumeric(Me))
       Return False
     End If
@@ -235,7 +235,7 @@ Partial Public Class frmNewLookStaffEdit_API
         CType(GetOverrideMinHoursValueCheckBox(Me), uctGroupCheck)(False) AndAlso
         GetNumericValue2(GetOverrideMinHoursValueNumeric(Me)) = 0D Then
       scrMain(True) = CStr(GetItemByIndex(354794))
-      Dialogs2.Dialogs2.ShowMessage(Me, StringResources2.StringTable.GetMessageText(422638), MsgBoxStyle.OkOnly, Nothing)
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringResources2.StringTable.GetMessageText(422638), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(GetOverrideMinHoursValueNumeric(Me))
       Return False
     End If
@@ -243,16 +243,16 @@ Partial Public Class frmNewLookStaffEdit_API
     'department
     If mbAllowSetDept AndAlso CType(ReadDepartmentCombo(Me), NewCombo).SelectedIndex = -1 Then
       ' Only the panel is scrolled here; no control gets focus.
-      CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(969256))
-      Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(422768)), MsgBoxStyle.OkOnly, Nothing)
+      CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(969256))
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(422768)), MsgBoxStyle.OkOnly, Nothing)
       Return False
     End If
 
     'main store & payroll code
     If mbStoreReq Then
       If CType(GetMainStoreCombo(Me), uctSortedCombo)(False) = -1 Then
-        CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = StringResources2.StringTable.GetMessageText(969240)
-        Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(422870)), MsgBoxStyle.OkOnly, Nothing)
+        CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = StringResources2.StringTable.GetMessageText(969240)
+        MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(422870)), MsgBoxStyle.OkOnly, Nothing)
         CType(GetMainStoreCombo(Me), Control).Focus()
         Return False
       End If
@@ -282,7 +282,7 @@ Partial Public Class frmNewLookStaffEdit_API
           ' the staff member's original sites and duplicates are not allowed.
           If (CompareStrings20(sStaffCode, "", False) <> 0 AndAlso Not mOrig.Sites.Contains(grDet.SiteName)) And
               Not _comodFiles.GarviDex.AllowDuplicatePayrollCode Then
-            Dialogs2.Dialogs2.ShowMessage(Me, CStr(ConcatTwoStrings(modAPIStaffv2_0.StaffName(msSiteName, mStaffMemberToChange, False, True, sStaffCode, _comodMain.UsingXero(False), IsPayrollMode2(), False, False, "", False, False), GetItemByIndex(422974))), MsgBoxStyle.OkOnly, Nothing)
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(ConcatTwoStrings(modAPIStaffv2_0.StaffName(msSiteName, mStaffMemberToChange, False, True, sStaffCode, _comodMain.UsingXero(False), IsPayrollMode2(), False, False, "", False, False), GetItemByIndex(422974))), MsgBoxStyle.OkOnly, Nothing)
             Return False
           End If
         End If
@@ -307,7 +307,7 @@ Partial Public Class frmNewLookStaffEdit_API
         CompareDates3(TextToDate(GetPickerValue(GetTerminateDatePicker2(Me)).ToShortDateString()), TextToDate(GetNow().ToShortDateString())) >= 0 Then
       sError = CStr(CheckUpdateOk(mfrmParent, GetSortedComboText(GetMainStoreCombo(Me)), sFullName, Not mbForEdit))
       If sError <> "" Then
-        Dialogs2.Dialogs2.ShowMessage(Me, sError, MsgBoxStyle.Exclamation, Nothing)
+        MessageDialogs.MessageBoxCompat.ShowMessage(Me, sError, MsgBoxStyle.Exclamation, Nothing)
         ntbFirstName.Focus()
         Return False
       End If
@@ -325,8 +325,8 @@ Partial Public Class frmNewLookStaffEdit_API
           Not _comodFiles.GarviDex.FortnightlyTimesheet Then
         sMsg = CStr(GetItemByIndex(125904))
       End If
-      CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(40184))
-      Dialogs2.Dialogs2.ShowMessage(Me, CStr(ConcatThreeStrings8(GetItemByIndex(338638), sMsg, GetItemByIndex(338700))), MsgBoxStyle.OkOnly, Nothing)
+      CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(40184))
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(ConcatThreeStrings8(GetItemByIndex(338638), sMsg, GetItemByIndex(338700))), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(GetHoursUpDown(Me))
       Return False
     End If
@@ -335,7 +335,7 @@ Partial Public Class frmNewLookStaffEdit_API
     If mbOverrideReq AndAlso CType(GetOverrideHoursCheck(Me), uctGroupCheck)(False) AndAlso
         GetNumericValue2(GetOverrideHoursNumeric(Me)) = 0D Then
       scrMain(True) = CStr(GetItemByIndex(40184))
-      Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(423068)), MsgBoxStyle.OkOnly, Nothing)
+      MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(423068)), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(nudOverrideHours)
       Return False
     End If
@@ -348,8 +348,8 @@ Partial Public Class frmNewLookStaffEdit_API
         For iRateRow = 1 To GetRowAddCount(CType(GetRatesGrid3(Me), uctGrid).usrRows) - 1
           If IsRowVisible(GetUsrRow(ngrRates, iRateRow)) AndAlso ToBool(CType(GetUsrRow(ngrRates, iRateRow), uctGrid.rowInfo).Tag) Then
             If GetCellValue5(GetCell(GetRatesGrid3(Me), 1, iRateRow)) = 0 Then
-              CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(964320))
-              Dialogs2.Dialogs2.ShowMessage(Me, CStr(ToStringValue8(ConcatObjects(StringResources2.StringTable.GetMessageText(971262), CType(GetCell(GetRatesGrid3(Me), 0, iRateRow), uctGrid.cellInfo).Value) & GetItemByIndex(338700))), MsgBoxStyle.OkOnly, Nothing)
+              CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(964320))
+              MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(ToStringValue8(ConcatObjects(StringResources2.StringTable.GetMessageText(971262), CType(GetCell(GetRatesGrid3(Me), 0, iRateRow), uctGrid.cellInfo).Value) & GetItemByIndex(338700))), MsgBoxStyle.OkOnly, Nothing)
               CType(GetRatesGrid3(Me), Control).Focus()
               Return False
             End If
@@ -359,8 +359,8 @@ Partial Public Class frmNewLookStaffEdit_API
 
       'cost centre
       If _comodFiles.GarviDex.UseCostCentres AndAlso GetNewComboSelectedIndex(GetCostCentreCombo2(Me)) = -1 Then
-        CType(GetMainScrollPanel(Me), NewLookControls.MainSplitContainer)(True) = CStr(GetItemByIndex(321170))
-        Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(423194)), MsgBoxStyle.OkOnly, Nothing)
+        CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(321170))
+        MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(423194)), MsgBoxStyle.OkOnly, Nothing)
         FocusControl3(GetCostCentreCombo2(Me))
         Return False
       End If
@@ -417,7 +417,7 @@ Partial Public Class frmNewLookStaffEdit_API
             siteItem = Nothing
           Next
 
-          Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(423444)) & CType(GetFirstNameTextBox2(Me), NewTextBox).Text & CStr(GetItemByIndex(4832)) & CStr(GetNewTextBoxText(GetSurnameTextBox2(Me))) & CStr(GetItemByIndex(423476)) & sSiteList, MsgBoxStyle.OkOnly, Nothing)
+          MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(423444)) & CType(GetFirstNameTextBox2(Me), NewTextBox).Text & CStr(GetItemByIndex(4832)) & CStr(GetNewTextBoxText(GetSurnameTextBox2(Me))) & CStr(GetItemByIndex(423476)) & sSiteList, MsgBoxStyle.OkOnly, Nothing)
           Return False
         End If
       End If
@@ -432,7 +432,7 @@ Partial Public Class frmNewLookStaffEdit_API
       If Not (_comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau) Then
         If CType(GetFlareEmploymentBasisCombo(Me), NewCombo).SelectedIndex = -1 Then
           scrMain(True) = CStr(GetItemByIndex(243254))
-          Dialogs2.Dialogs2.ShowMessage(Me, CStr(GetItemByIndex(423624)), MsgBoxStyle.OkOnly, Nothing)
+          MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(423624)), MsgBoxStyle.OkOnly, Nothing)
           FocusControl3(GetFlareEmploymentBasisCombo(Me))
           Return False
         End If

@@ -442,7 +442,7 @@ Partial Class frmNewLookSurveySettings
         Me.nlDTDefer.MaximumSize = New System.Drawing.Size(120, 33)
         Me.nlDTDefer.MinimumSize = New System.Drawing.Size(120, 33)
         Me.nlDTDefer.Name = "nlDTDefer"
-        Me.nlDTDefer.PickerWidth = 130
+        Me.nlDTDefer.SetWidth = 130
         Me.nlDTDefer.ShowUpDown = True
         Me.nlDTDefer.Size = New System.Drawing.Size(120, 33)
         Me.nlDTDefer.Style = WelroDex.NewDateTimePicker.PickerStyle.TIME
@@ -500,7 +500,7 @@ Partial Class frmNewLookSurveySettings
         Me.nldtToDate.MaximumSize = New System.Drawing.Size(145, 33)
         Me.nldtToDate.MinimumSize = New System.Drawing.Size(145, 33)
         Me.nldtToDate.Name = "nldtToDate"
-        Me.nldtToDate.PickerWidth = 130
+        Me.nldtToDate.SetWidth = 130
         Me.nldtToDate.Size = New System.Drawing.Size(145, 33)
         Me.nldtToDate.Style = WelroDex.NewDateTimePicker.PickerStyle.DATE
         Me.nldtToDate.TabIndex = 7
@@ -538,7 +538,7 @@ Partial Class frmNewLookSurveySettings
         Me.nldtFromDate.MaximumSize = New System.Drawing.Size(145, 33)
         Me.nldtFromDate.MinimumSize = New System.Drawing.Size(145, 33)
         Me.nldtFromDate.Name = "nldtFromDate"
-        Me.nldtFromDate.PickerWidth = 130
+        Me.nldtFromDate.SetWidth = 130
         Me.nldtFromDate.Size = New System.Drawing.Size(145, 33)
         Me.nldtFromDate.Style = WelroDex.NewDateTimePicker.PickerStyle.DATE
         Me.nldtFromDate.TabIndex = 5

@@ -19,7 +19,7 @@ Partial Public Class frmNewLookTimesheet_API
     End Sub
 
     Friend Shared Sub RefreshControl2(a As Object)
-        DirectCast(a, NewLookControls.MainSplitContainer).Refresh()
+        DirectCast(a, ClientControls.ButtonListPanel).Refresh()
     End Sub
 
     Friend Shared Function IsStaffTerminatedBefore(a As Object, BeforeDate As Date) As Boolean

@@ -50,8 +50,8 @@ Partial Public Class frmNewLookTimesheet_API
         LocOpts.Time.HideCosts = Not Access.Allowed(enumUserPerm.SEE_FINANCIALS)
         
         If LocOpts.Roster.NLRosterTabsOverride Then
-            scrDays.TabFontSize = LocOpts.Roster.NlRosterTabFontSize
-            scrDays.TabWidth = LocOpts.Roster.NLRosterTabWidth
+            scrDays.SetFontSize(LocOpts.Roster.NlRosterTabFontSize)
+            scrDays.SetButtonWidth(LocOpts.Roster.NLRosterTabWidth)
         End If
 
         If ENABLE_REBRAND Then

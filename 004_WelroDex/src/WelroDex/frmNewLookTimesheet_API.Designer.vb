@@ -56,7 +56,7 @@ Partial Public Class frmNewLookTimesheet_API
     Friend WithEvents NewLabel2 As WelroDex.NewLabel
     Friend WithEvents nlbTotalHours As WelroDex.NewLabel
     Friend WithEvents nlbTotalCost As WelroDex.NewLabel
-    Friend WithEvents scrDays As WelroDex.NewLookControls.MainSplitContainer
+    Friend WithEvents scrDays As ClientControls.ButtonListPanel
     Friend WithEvents nlchkShowCostPerShift As WelroDex.NewCheckBox
     Friend WithEvents pnlSales As System.Windows.Forms.Panel
     Friend WithEvents nlbtnReloadSales As WelroDex.NewButton

@@ -69,8 +69,8 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 
     ' Do this here instead of earlier so it doesn't overwrite the saved file options.
     If LocOpts.Roster.NLRosterTabsOverride = True Then
-      scrDays.NewDayLabelFontSize = LocOpts.Roster.NlRosterTabFontSize
-      scrDays.NewDayLabelWidth = LocOpts.Roster.NLRosterTabWidth
+      scrDays.SetFontSize(LocOpts.Roster.NlRosterTabFontSize)
+      scrDays.SetButtonWidth(LocOpts.Roster.NLRosterTabWidth)
     End If
 
     If modRebrand.ENABLE_REBRAND Then UpdateBrandTheme()

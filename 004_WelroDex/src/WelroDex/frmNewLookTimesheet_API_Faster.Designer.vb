@@ -574,7 +574,7 @@ Partial Class frmNewLookTimesheet_API_Faster
         'ntbNotes
         '
         Me.ntbNotes.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.ntbNotes.EditMask = Nothing
+        Me.ntbNotes.EditMaskActual = Nothing
         Me.ntbNotes.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.749999!, System.Drawing.FontStyle.Bold)
         Me.ntbNotes.HintText = "Notes"
         Me.ntbNotes.Location = New System.Drawing.Point(6, 27)
@@ -830,7 +830,7 @@ Partial Class frmNewLookTimesheet_API_Faster
         'nltxtSearch
         '
         Me.nltxtSearch.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.nltxtSearch.EditMask = Nothing
+        Me.nltxtSearch.EditMaskActual = Nothing
         Me.nltxtSearch.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.749999!, System.Drawing.FontStyle.Bold)
         Me.nltxtSearch.HintText = "Search"
         Me.nltxtSearch.Location = New System.Drawing.Point(7, 9)
@@ -972,18 +972,18 @@ Partial Class frmNewLookTimesheet_API_Faster
         Me.scrDays.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.scrDays.BackColor = System.Drawing.Color.White
-        Me.scrDays.ButtonPadding = 3
-        Me.scrDays.ButtonWidth = 115
+        Me.scrDays.SetGapSize(3)
+        Me.scrDays.SetButtonWidthValue(115)
         Me.scrDays.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.749999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.scrDays.HintText = "8"
+        Me.scrDays.SetSearchText("8")
         Me.scrDays.Items = CType(resources.GetObject("scrDays.Items"), System.Collections.Generic.List(Of String))
         Me.scrDays.Location = New System.Drawing.Point(1, 116)
         Me.scrDays.Margin = New System.Windows.Forms.Padding(4)
         Me.scrDays.MaximumSize = New System.Drawing.Size(2560, 40)
         Me.scrDays.MinimumSize = New System.Drawing.Size(600, 40)
         Me.scrDays.Name = "scrDays"
-        Me.scrDays.ScaledFontSize = 9.749999!
-        Me.scrDays.ScrollStep = 115
+        Me.scrDays.SetFontSize(9.749999!)
+        Me.scrDays.SetButtonWidth(115)
         Me.scrDays.SelectedIndex = 0
         Me.scrDays.Size = New System.Drawing.Size(994, 40)
         Me.scrDays.TabIndex = 17

@@ -46,5 +46,256 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         End Try
     End Sub
 
+    Friend Shared Function LookupValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Shared Function CountDays(ByVal days As Object) As Integer
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.CountDays(days)
+    End Function
+
+    Friend Shared Function CountStaffEntries(ByVal entries As Object) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CountStaffEntries(entries)
+    End Function
+
+    Friend Shared Function CountStrings(ByVal a As Object) As Integer
+        Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.CountStrings(a)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetBaseTimesheet(ByVal form As Object, ByVal UseRosterIfTimesheetDoesntExist As Boolean, ByVal node As Object, ByVal IsWeekly As Boolean, ByVal WeekStartDate As Date, ByVal group As Object, ByVal ReEnableControlsOnSuccess As Boolean, ByVal SwitchBack As Boolean) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetBaseTimesheet(form, UseRosterIfTimesheetDoesntExist, node, IsWeekly, WeekStartDate, group, ReEnableControlsOnSuccess, SwitchBack)
+    End Function
+
+    Friend Shared Function GetCellTag(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetCellTag(a)
+    End Function
+
+    Friend Shared Function GetCellValue(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetCellValue(a)
+    End Function
+
+    Friend Shared Function GetGridRowAt(ByVal a As Object, ByVal b As Integer) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetGridRowAt(a, b)
+    End Function
+
+    Friend Shared Function GetGridRowCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetGridRowCount(a)
+    End Function
+
+    Friend Shared Function GetGridRows(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetGridRows(a)
+    End Function
+
+    Friend Shared Function GetGroupsAt(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGroupsAt(groups, PeriodStartDate)
+    End Function
+
+    Friend Shared Function GetHandCursor() As Cursor
+        Return Global.AppSettings.ControlHelpers.GetHandCursor()
+    End Function
+
+    Friend Shared Function GetTimesheetEndDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetEndDate(timesheet)
+    End Function
+
+    Friend Shared Function GetTimesheetStartDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetStartDate(timesheet)
+    End Function
+
+    Friend Shared Function IndexOfShift(ByVal Day As Timesheet.Day, ByVal StaffCode As String) As Integer
+        Return Global.WelroDex.TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(Day, StaffCode)
+    End Function
+
+    Friend Shared Sub InvalidateControl(ByVal control As Object)
+        Global.Availability.Dialogs.AvailabilityForm.InvalidateControl(control)
+    End Sub
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function IsEntryTerminated(ByVal entry As Object) As Boolean
+        Return Global.RosterPrinting2.RosterPrintHelper.IsEntryTerminated(entry)
+    End Function
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Function ParseDate(ByVal a As Object) As Date
+        Return Global.RosterPrinting2.RosterPrintHelper.ParseDate(a)
+    End Function
+
+    Friend Shared Sub ProcessPendingEvents()
+        Global.Availability.Dialogs.AvailabilityForm.ProcessPendingEvents()
+    End Sub
+
+    Friend Shared Sub RefreshControl(ByVal control As Object)
+        Global.App.RosterHelpers.RefreshControl(control)
+    End Sub
+
+    Friend Shared Sub SetBackColor(ByVal a As Object, ByVal b As Color)
+        Global.WelroDex.RosterStripAPIv1_0.SetBackColor(a, b)
+    End Sub
+
+    Friend Shared Sub SetButtonText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetForeColor(ByVal control As Object, ByVal value As Color)
+        Global.WelroDex.frmImportAccruals.SetForeColor(control, value)
+    End Sub
+
+    Friend Shared Function ShowMessage(ByVal owner As IWin32Window, ByVal text As String, Optional ByVal Style As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal caption As Object = Nothing) As DialogResult
+        Return Global.MessageDialogs.MessageBoxCompat.ShowMessage(owner, text, Style, caption)
+    End Function
+
+    Friend Shared Function ToStringValue(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToStringValue(text)
+    End Function
+
+    Friend Shared Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
+    End Function
+
+    Friend Shared Sub CloseForm2(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function GetAdjustmentsButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nbtAdjustments
+    End Function
+
+    Friend Shared Function GetBelowTopPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).pnlBelowTop
+    End Function
+
+    Friend Shared Function GetButtonText(ByVal target As Object) As Object
+        Return DirectCast(target, ButtonBase).Text
+    End Function
+
+    Friend Shared Function GetCalcPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).pnlCalc
+    End Function
+
+    Friend Shared Function GetCellEventColumnIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, DataGridViewCellEventArgs).ColumnIndex
+    End Function
+
+    Friend Shared Function GetEndOfDayPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).pnlEndOfDay
+    End Function
+
+    Friend Shared Function GetFlipTimesCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nckFlipTimes
+    End Function
+
+    Friend Shared Function GetHideUnpaidRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nraHideUnpaid
+    End Function
+
+    Friend Shared Function GetLabel6(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).Label6
+    End Function
+
+    Friend Shared Function GetLockDayButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nbtLockDay
+    End Function
+
+    Friend Shared Function GetMainPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).pnlMain
+    End Function
+
+    Friend Shared Function GetMarkAlreadySentButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nbtMarkAlreadySent
+    End Function
+
+    Friend Shared Function GetPanel1(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).Panel1
+    End Function
+
+    Friend Shared Function GetPreSubmitPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).pnlPreSubmit
+    End Function
+
+    Friend Shared Function GetResetButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nbtReset
+    End Function
+
+    Friend Shared Function GetRowIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, DataGridViewCellEventArgs).RowIndex
+    End Function
+
+    Friend Shared Function GetSalesGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).ndgSales
+    End Function
+
+    Friend Shared Function GetSalesLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nlbSales
+    End Function
+
+    Friend Shared Function GetSubmitButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nbtSubmit
+    End Function
+
+    Friend Shared Function GetSubmitGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).ngrSubmit
+    End Function
+
+    Friend Shared Function GetTopPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).pnlTop
+    End Function
+
+    Friend Shared Sub SetBackColour(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, Form).BackColor = value
+    End Sub
+
+    Friend Shared Sub SetButtonEnabled(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Control).Enabled = value
+    End Sub
+
+    Friend Shared Sub SetCursor(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Control).Cursor = DirectCast(value, Cursor)
+    End Sub
+
+    Friend Shared Function GetFinaliseAllLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nlbFinaliseAll
+    End Function
+
+    Friend Shared Function GetFinaliseLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).nlbFinalise
+    End Function
+
+    Friend Shared Function GetMemberName(ByVal target As Object) As Object
+        Return Global.WelroDex.clsSkin2.GetMemberName(target)
+    End Function
+
+    Friend Shared Sub SetProgressValue(ByVal target As Object, ByVal value As Integer)
+        Global.WelroDex.frmImportStaff_API.SetProgressValue(target, value)
+    End Sub
+
+    Friend Shared Function GetColumnCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of PayGroup.Column)).Count
+    End Function
+
+    Friend Shared Function GetColumnIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, DataGridViewCellMouseEventArgs).ColumnIndex
+    End Function
 End Class
 End Namespace

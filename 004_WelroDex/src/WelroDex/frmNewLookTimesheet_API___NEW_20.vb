@@ -181,15 +181,15 @@ Partial Public Class frmNewLookTimesheet_API
 
 		Me.lblPublished.ForeColor = modNewLookColours.REBRAND_FG
 		Me.Label6.ForeColor = modNewLookColours.REBRAND_FG
-		Me.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
+		Me.BackColor = modNewLookColours.REBRAND_BG
 		Me.pnlMain.BackColor = modNewLookColours.REBRAND_BG
-		Me.pnlEndOfDay.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
+		Me.pnlEndOfDay.BackColor = modNewLookColours.REBRAND_BG
 		Me.scrDays.BackColor = modNewLookColours.REBRAND_BG
-		Me.Panel5.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
-		Me.pnlTop.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
-		Me.pnlBelowTop.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
+		Me.Panel5.BackColor = modNewLookColours.REBRAND_BG
+		Me.pnlTop.BackColor = modNewLookColours.REBRAND_BG
+		Me.pnlBelowTop.BackColor = modNewLookColours.REBRAND_BG
 		Me.NewLabel1.ForeColor = modNewLookColours.REBRAND_DARK_GREY
-		Panel1.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
+		Panel1.BackColor = modNewLookColours.REBRAND_BG
 		Me.Panel2.BackColor = modNewLookColours.REBRAND_MAGENTA
 
 		' The source form may not exist yet, so its theme is only updated when it is set.
@@ -197,7 +197,7 @@ Partial Public Class frmNewLookTimesheet_API
 			Me._timesheetSource.UpdateBrandTheme()
 		End If
 
-		Me.NewLabel3.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
+		Me.NewLabel3.BackColor = modNewLookColours.REBRAND_BG
 		Me.NewLabel3.ForeColor = modNewLookColours.REBRAND_FG
 		Me.NewLabel7.BackColor = modNewLookColours.REBRAND_BG
 		Me.NewLabel7.ForeColor = modNewLookColours.REBRAND_FG
@@ -207,7 +207,7 @@ Partial Public Class frmNewLookTimesheet_API
 		' Dark mode shows notes in white on the main background; otherwise black on white.
 		If IsRebrandDarkMode() Then
 			Me.ntbNotes.ForeColor = Color.White
-			Me.ntbNotes.BackColor = modNewLookColours.REBRAND_MAIN_BG_COLOUR
+			Me.ntbNotes.BackColor = modNewLookColours.REBRAND_BG
 			Me.ntbNotes.ForeColor = Color.White
 		Else
 			Me.ntbNotes.ForeColor = Color.Black

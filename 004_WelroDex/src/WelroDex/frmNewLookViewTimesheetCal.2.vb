@@ -212,7 +212,7 @@ Partial Class frmNewLookViewTimesheetCal
         Me.ntbViewTimesheet.Dock = System.Windows.Forms.DockStyle.Top
         Me.ntbViewTimesheet.HighlightColor = System.Drawing.Color.DarkGray
         Me.ntbViewTimesheet.HighlightOnClick = True
-        Me.ntbViewTimesheet.IconImage = CType(resources.GetObject("ntbViewTimesheet.IconImage"), System.Drawing.Image)
+        Me.ntbViewTimesheet.Icon = CType(resources.GetObject("ntbViewTimesheet.IconImage"), System.Drawing.Image)
         Me.ntbViewTimesheet.IconStyle = WelroDex.NewTitleBar.ICON_STYLE.FarLeft
         Me.ntbViewTimesheet.IconVisible = WelroDex.NewTitleBar.ICON_VISIBLE.No
         Me.ntbViewTimesheet.Location = New System.Drawing.Point(3, 3)
@@ -765,11 +765,11 @@ Partial Class frmNewLookViewTimesheetCal
         '
         Me.scrTabs.AutoSize = False
         Me.scrTabs.BackColor = System.Drawing.Color.White
-        Me.scrTabs.ButtonSpacing = 3
-        Me.scrTabs.DefaultButtonWidth = 115
+        Me.scrTabs.SetGapSize(3)
+        Me.scrTabs.SetButtonWidthValue(115)
         Me.scrTabs.Dock = System.Windows.Forms.DockStyle.Top
         Me.scrTabs.Font = New System.Drawing.Font("Segoe UI", 9.749999!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.scrTabs.ImageList = Nothing
+        Me.scrTabs.SetSearchText(Nothing)
         ' Items is read from the resources as a List(Of String). A resource of another type makes
         ' CType throw, and a missing key gives Nothing.
         Me.scrTabs.Items = CType(resources.GetObject("scrTabs.Items"), System.Collections.Generic.List(Of String))
@@ -780,7 +780,7 @@ Partial Class frmNewLookViewTimesheetCal
         Me.scrTabs.MaximumSize = New System.Drawing.Size(3840, 40)
         Me.scrTabs.MinimumSize = New System.Drawing.Size(375, 40)
         Me.scrTabs.Name = "scrTabs"
-        Me.scrTabs.SelectedFontSize = 9.749999!
+        Me.scrTabs.SetFontSize(9.749999!)
         Me.scrTabs.SetButtonWidth(115)
         ' SelectedIndex is set after Items is assigned, so index 0 refers to the loaded list.
         Me.scrTabs.SelectedIndex = 0

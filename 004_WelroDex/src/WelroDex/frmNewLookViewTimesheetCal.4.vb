@@ -161,7 +161,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         _arrStoresOrderByRoles.Add(StringTable.StringTable.GetMessageText(235908))
         _arrStores.Add(StringTable.StringTable.GetMessageText(235908))
 
-        scrTabs.P0O5TAkEJYk(_arrStoresOrderByRoles, _arrStores)
+        scrTabs.SetItemsAndData(_arrStoresOrderByRoles, _arrStores)
 
         ConfigureBreakdownGrid()
     End Sub

@@ -58,5 +58,40 @@ Partial Public Class frmOnboardingConfig
         End Try
     End Sub
 
+    Friend Shared Function GetObjectByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetCustomInputMaxLengthTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmOnboardingConfig).txtcustomInputMaxLength
+    End Function
+
+    Friend Shared Function GetCustomPromptSeqTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmOnboardingConfig).txtCustomPromptSeq
+    End Function
+
+    Friend Shared Function GetCustomPromptTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmOnboardingConfig).txtCustomPrompt
+    End Function
+
+    Friend Shared Function GetSectionEnabledCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmOnboardingConfig).chkSectionEnabled
+    End Function
+
+    Friend Shared Function GetUserPromptOptionListTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmOnboardingConfig).txtUserPromptOptionList
+    End Function
+
+    Friend Shared Sub SetOnBoardingSiteCode(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingConfig).SiteCode = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetPromptOptionList(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, UserPrompt).OptionList = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetPromptType(ByVal target As Object, ByVal value As UserPrompt.eOnboardingInputTypes)
+        DirectCast(target, UserPrompt).PromptType = value
+    End Sub
 End Class
 End Namespace

@@ -13,8 +13,8 @@ Partial Class frmOnboardingStaffManagement
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents btnDelete As System.Windows.Forms.Button
     Friend WithEvents btnClear As System.Windows.Forms.Button
-    Friend WithEvents _dteDOB As C1.Win.C1Input.C1DateEdit
-    Friend WithEvents _dteStart As C1.Win.C1Input.C1DateEdit
+    Friend WithEvents dteDOB As C1.Win.C1Input.C1DateEdit
+    Friend WithEvents dteStart As C1.Win.C1Input.C1DateEdit
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents cmbStatus As System.Windows.Forms.ComboBox
     Friend WithEvents PreviewBrowser As System.Windows.Forms.WebBrowser

@@ -13,7 +13,10 @@ Partial Public Class frmOnboardingStaffManagement
 #Region "Startup\Form control functions"
 
 #Region "Populate Fields"
+    ' Repeats CurrentOnboardEmployee of frmOnboardingStaffManagement.3.vb (line 35), the copy that is built.
+#If False Then
     Public Property CurrentOnboardEmployee As OnBoardingStaffInfo
+#End If
 
     <MethodImpl(MethodImplOptions.NoInlining)> Public Function ReadEmployeeInfoByEmail(EmailStr As String) As Boolean
         ' Looks the record up by email for the current site. Returns False when none exists,

@@ -16,7 +16,10 @@ Namespace WelroDex
 Partial Public Class frmOnboardingStaffManagement
     Inherits System.Windows.Forms.Form
 
+    ' Repeats dteDOB of frmOnboardingStaffManagement.2.designer.vb (line 16), the designer copy that is built.
+#If False Then
     Friend WithEvents dteDOB As C1.Win.C1Input.C1DateEdit
+#End If
 
     Private Sub DownloadSfnDeclaration(sender As Object, e As EventArgs) Handles btnSaveSFN.Click
 

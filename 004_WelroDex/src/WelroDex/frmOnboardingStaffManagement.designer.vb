@@ -9,7 +9,7 @@ Partial Class frmOnboardingStaffManagement
     Friend WithEvents cmbgender As ComboBox
     Friend WithEvents Label9 As Label
     Friend WithEvents lblEmail As Label
-    Public WithEvents _txtEmail As TextBox
+    Public WithEvents txtEmail As TextBox
     Friend WithEvents cboStore As uctSortedCombo
     Friend WithEvents lblStore As Label
     Public WithEvents txtPayrollCode As TextBox
@@ -18,9 +18,9 @@ Partial Class frmOnboardingStaffManagement
     Public WithEvents txtDisplayName As TextBox
     Friend WithEvents lblDOB As Label
     Friend WithEvents lblFirstName As Label
-    Public WithEvents _txtFirstName As TextBox
+    Public WithEvents txtFirstName As TextBox
     Friend WithEvents lblSurname As Label
-    Public WithEvents _txtSurname As TextBox
+    Public WithEvents txtSurname As TextBox
     Friend WithEvents chkNonPayrollStaff As CheckBox
     Friend WithEvents gbOptionalPayInfo As GroupBox
     Friend WithEvents pnldept As Panel
@@ -34,7 +34,7 @@ Partial Class frmOnboardingStaffManagement
     Friend WithEvents btnSave As Button
     Friend WithEvents btnClose As Button
     Friend WithEvents Label15 As Label
-    Public WithEvents _txtPinCode As TextBox
+    Public WithEvents txtPinCode As TextBox
     Friend WithEvents Label14 As Label
     Friend WithEvents Label11 As Label
     Friend WithEvents Label7 As Label

@@ -54,5 +54,57 @@ Partial Public Class frmOnboardingStaffManagement
     Private _selectedStaffItem As StaffListItem
     Private _staffList As StaffList
     Private _staffListCache As StaffList
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Function StartProcess(ByVal fileName As Object) As Object
+        Return Global.WelroDex.Xero.modXero.StartProcess(fileName)
+    End Function
+
+    Friend Shared Function GetCmbStatus(ByVal target As Object) As Object
+        Return DirectCast(target, frmOnboardingStaffManagement).cmbStatus
+    End Function
+
+    Friend Shared Function GetContactEmail(ByVal target As Object) As Object
+        Return DirectCast(target, OnBoardingConfig.OnBoardingContactInfo).ContactEmail
+    End Function
+
+    Friend Shared Function GetEmailForgot(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).EmailForgot
+    End Function
+
+    Friend Shared Function GetFileStoreFileName(ByVal target As Object) As Object
+        Return DirectCast(target, SportalFileStore).FileStoreFileName
+    End Function
+
+    Friend Shared Function GetFirstName(ByVal target As Object) As Object
+        Return DirectCast(target, OnBoardingStaffInfo).FirstName
+    End Function
+
+    Friend Shared Function GetSfnDeclarationAttachment(ByVal target As Object) As Object
+        Return DirectCast(target, OnBoardingStaffInfo).SFNDeclarationAttachment
+    End Function
+
+    Friend Shared Function GetStaffPinCode(ByVal target As Object) As Object
+        Return DirectCast(target, OnBoardingStaffInfo).PinCode
+    End Function
+
+    Friend Shared Function IsDoNotSendToCentralisedPayroll(ByVal target As Object) As Boolean
+        Return DirectCast(target, OnBoardingStaffInfo).DoNotSendToCentralisedPayroll
+    End Function
+
+    Friend Shared Function IsNonPayrollStaff(ByVal target As Object) As Boolean
+        Return DirectCast(target, OnBoardingStaffInfo).NonPayrollStaff
+    End Function
+
+    Friend Shared Sub SetOnboardingStatus(ByVal target As Object, ByVal value As OnBoardingStaffInfo.eOnboardingStatus)
+        DirectCast(target, OnBoardingStaffInfo).OnBoardingStatus = value
+    End Sub
+
+    Friend Shared Sub SetWelcomeEmailSentToEmail(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingStaffInfo).WelcomeEmailSentToEmail = DirectCast(value, String)
+    End Sub
 End Class
 End Namespace

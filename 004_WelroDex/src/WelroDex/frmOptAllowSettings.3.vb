@@ -106,7 +106,7 @@ Namespace WelroDex
             End With
 
             ' Only roles from groups in effect at this moment are listed.
-            Dim roles As List(Of clGroups.clRole) = AllowanceHelpers.AllowanceUtils.GetOptAllowanceGroupRoles(_comodFiles.Groups.GetGroupsAt(Now))
+            Dim roles As List(Of clGroups.clRole) = AllowanceHelpers.AllowanceUtils.GetOptAllowanceGroupRoles(_comodFiles.Groups.GetPayGroupAt(Now))
             ' The caller must set retOptAllowances before this runs. It is the only source of
             ' saved allowances.
             Dim oAllowances As APIIDList(Of OptAllowance) = retOptAllowances

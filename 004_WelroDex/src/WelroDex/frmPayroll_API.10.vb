@@ -73,7 +73,7 @@ Namespace WelroDex
             ReadPayGroups(siteSubclub.PayGroupBatch)
 
             ' store the base details for multi pay details access
-            processTimesheet.PayGroups = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(Groups.GetPayGroupAtDate(p))
+            processTimesheet.PayGroups = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(Groups.GetPayGroupAt(p))
 
             ' check to see if this site is set a ss date.  If yes, then use this index to load day offset values
             If GarviDex.Sites(siteno).OverrideStartingWeekDayIndexPlusOne > 0 Then

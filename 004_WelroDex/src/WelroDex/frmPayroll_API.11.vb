@@ -48,7 +48,7 @@ Partial Public Class frmPayroll_API
             With _comodFiles.GarviDex.Sites(SiteIndex)
                 ' Created on demand so the company file lookup below always has an object to
                 ' search.
-                If _comodFiles.GlobalSettings.MYOB Is Nothing Then _comodFiles.GlobalSettings.MYOB = New clGlobalSettings.clMYOB
+                If _comodFiles.GlobalSettings.MYOB Is Nothing Then _comodFiles.GlobalSettings.MYOB = New clGlobalSettings.MyobSettings
 
                 Dim CompanyFileIndex As Integer = _comodFiles.GlobalSettings.MYOB.IndexOfCompanyFile(.SiteName)
 
@@ -57,7 +57,7 @@ Partial Public Class frmPayroll_API
                 ' A site with no company file gets an empty company file, default advanced
                 ' settings and an empty job number.
                 If CompanyFileIndex = -1 Then
-                    PayrollItem = New PayrollItem(.Server, .Password, "", New clGlobalSettings.clMYOB.clMYOBAdvanced, New Timesheet, New Timesheet, .SiteName, .FullSiteName, Dt, Fortnightly, .PayGroupBatch, "", "", .SeparatePayrollForMainSite, CustomisedAward)
+                    PayrollItem = New PayrollItem(.Server, .Password, "", New clGlobalSettings.MyobSettings.clMYOBAdvanced, New Timesheet, New Timesheet, .SiteName, .FullSiteName, Dt, Fortnightly, .PayGroupBatch, "", "", .SeparatePayrollForMainSite, CustomisedAward)
                 Else
                     ' The HR3 payroll format always gets an empty job number.
                     PayrollItem = New PayrollItem(.Server, .Password, _comodFiles.GlobalSettings.MYOB.CompanyFiles(CompanyFileIndex).CompanyFile, _comodFiles.GlobalSettings.MYOB.CompanyFiles(CompanyFileIndex).MYOBAdvanced, New Timesheet, New Timesheet, .SiteName, .FullSiteName, Dt, Fortnightly, .PayGroupBatch, If(_comodFiles.GarviDex.PayrollFormat = enmPayrollFormat.HR3, "", _comodFiles.GlobalSettings.MYOB.CompanyFiles(CompanyFileIndex).JobNumber), "", .SeparatePayrollForMainSite, CustomisedAward)
@@ -215,6 +215,8 @@ Partial Public Class frmPayroll_API
 
     End Sub
 
+    ' Repeats PrintSelectedStores of frmPayroll_API.10.vb (line 183), the copy that is built.
+#If False Then
     Private Sub PrintSelectedStores(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim PrintData As New clPrintData
         Dim ReportTitle As String = ""
@@ -246,6 +248,7 @@ Partial Public Class frmPayroll_API
         Dim PrintForm As New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(365034), StringTable.StringTable.GetMessageText(365072), ReportTitle, PrintData, New ObsaTo.Core.CustomisedAward, True, ReportOption, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
         PrintForm.ShowDialog()
     End Sub
+#End If
 
 End Class
 End Namespace

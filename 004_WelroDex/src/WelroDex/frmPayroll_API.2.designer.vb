@@ -23,7 +23,10 @@ Namespace WelroDex
         Protected WithEvents btnGoPartPeriod As System.Windows.Forms.Button
         Protected WithEvents grpStores_0 As System.Windows.Forms.GroupBox
         Protected WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+        ' Repeats Label5 and Label3 of frmPayroll_API.designer.vb (lines 5-6) under their backing-field names; the designer copies are built.
+#If False Then
         Protected WithEvents _Label5 As System.Windows.Forms.Label
         Protected WithEvents _Label3 As System.Windows.Forms.Label
+#End If
     End Class
 End Namespace

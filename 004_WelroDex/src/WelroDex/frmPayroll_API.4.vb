@@ -121,7 +121,7 @@ Partial Public Class frmPayroll_API
 
         InitialiseButtons()
 
-        Dim objGroup As clGroups.clPayGroup = _comodFiles.Groups.Group(Now)
+        Dim objGroup As clGroups.clPayGroup = _comodFiles.Groups.GetPayGroupAt(Now)
 
         If Not AppSettings.ControlHelpers.CaptureInProgress Then
             btnPrintStaffAccruals.Visible = objGroup.UsesAccruals()

@@ -38,5 +38,72 @@ Partial Public Class frmPayroll_API
     'BEP-183
     Private _centralExportPrefix As String
 
+    Friend Shared Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ConvertStaffForPrinting(ByVal staffList As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertStaffForPrinting(staffList)
+    End Function
+
+    Friend Shared Function ConvertToString(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.ConvertToString(a)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetDayByDate(ByVal days As Object, ByVal day As Date) As Object
+        Return Global.CompilerShims.RosterHelpers.GetDayByDate(days, day)
+    End Function
+
+    Friend Shared Function GetTableRows(ByVal table As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.GetTableRows(table)
+    End Function
+
+    Friend Shared Function GetTimesheetEndDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetEndDate(timesheet)
+    End Function
+
+    Friend Shared Function GetTimesheetStartDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetStartDate(timesheet)
+    End Function
+
+    Friend Shared Function IsPayrollMode() As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsPayrollMode()
+    End Function
+
+    Friend Shared Function GetAdjustmentCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of ObsaTo.Core.Timesheet.Adjustment)).Count
+    End Function
+
+    Friend Shared Function GetBtnExceptions(ByVal target As Object) As Object
+        Return DirectCast(target, frmPayroll_API).btnExceptions
+    End Function
+
+    Friend Shared Function GetBtnReallocate(ByVal target As Object) As Object
+        Return DirectCast(target, frmPayroll_API).btnReallocate
+    End Function
+
+    Friend Shared Function GetLblProcess(ByVal target As Object) As Object
+        Return DirectCast(target, frmPayroll_API).lblProcess
+    End Function
+
+    Friend Shared Function GetListItemBackColor(ByVal target As Object) As Color
+        Return DirectCast(target, ListViewItem).BackColor
+    End Function
+
+    Friend Shared Function GetRuleCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of ObsaTo.Core.Rule)).Count
+    End Function
+
+    Friend Shared Function GetColumnCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of ObsaTo.Core.PayGroup.Column)).Count
+    End Function
+
+    Friend Shared Function GetSplitCount(ByVal target As Object) As Integer
+        Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Timesheet.Split)).Count
+    End Function
 End Class
 End Namespace

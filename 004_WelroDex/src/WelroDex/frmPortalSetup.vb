@@ -59,5 +59,80 @@ Partial Public Class frmPortalSetup
     ''' </summary>
     Private _activeTab As TabPage
 
+    Friend Shared Function LookupResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Function GetChkClockAlertOption(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkEnableClockAlerts
+    End Function
+
+    Friend Shared Function GetChkEmailAdminLeave(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkEmailAdminLeave
+    End Function
+
+    Friend Shared Function GetChkEmailStaffNotes(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkEmailStaffNotes
+    End Function
+
+    Friend Shared Function GetChkEnableClockAlerts(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkEnableClockAlerts
+    End Function
+
+    Friend Shared Function GetChkMultipleAuth(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkMultipleAuth
+    End Function
+
+    Friend Shared Function GetChkMultipleAuthDailyStf(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkMultipleAuthDailyStf
+    End Function
+
+    Friend Shared Function GetChkSendNotificationToEmp(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkSendNotificationToEmp
+    End Function
+
+    Friend Shared Function GetChkShowClocktimesOnApp(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkShowClocktimesOnApp
+    End Function
+
+    Friend Shared Function GetChkShowPaidtimesOnApp(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkShowPaidtimesOnApp
+    End Function
+
+    Friend Shared Function GetExpNoAvailabilityRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).rdExp_NoAvailability
+    End Function
+
+    Friend Shared Function GetExpYesAvailabilityRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).rdExp_YesAvailability
+    End Function
+
+    Friend Shared Function GetGrdEmailDetails(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).grdEmailDetails
+    End Function
+
+    Friend Shared Function GetSqlConnection(ByVal target As Object) As Object
+        Return DirectCast(target, clsSqlConnection).Connection
+    End Function
+
+    Friend Shared Function GetViewCompleteRosterCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).chkViewCompleteRoster
+    End Function
+
+    Friend Shared Function GetYesRosterRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmPortalSetup).rd_Yes_Roster
+    End Function
 End Class
 End Namespace

@@ -88,5 +88,12 @@ Partial Public Class frmQualification_API
 
     End Sub
 
+    Friend Shared Function GetResourceText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetQualificationsGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmQualification_API).grdQualifications
+    End Function
 End Class
 End Namespace

@@ -57,5 +57,56 @@ Partial Public Class frmRGAccruals
         MyBase.Dispose(disposing)
     End Sub
 
+    Friend Shared Function GetLocalizedText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetSiteGroups(ByVal siteFiles As Object, ByVal frm As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetSiteGroups(siteFiles, frm)
+    End Function
+
+    Friend Shared Function GetSiteStaffList(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteStaffList(siteFiles)
+    End Function
+
+    Friend Shared Function IsEmployeeInAllowedDepartments(ByVal siteFiles As Object, ByVal staff As Object) As Boolean
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.IsEmployeeInAllowedDepartments(siteFiles, staff)
+    End Function
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Function GetAccrualsUnderRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGAccruals).AccrualsUnderRadio
+    End Function
+
+    Friend Shared Function GetIncludeEstimatedCostBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGAccruals).chkIncludeEstimatedCost
+    End Function
+
+    Friend Shared Function GetReportAsSubsites(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
+    End Function
+
+    Friend Shared Function GetSelectionTab(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGAccruals).SelectionTabPage
+    End Function
+
+    Friend Shared Function GetSurnameFirstNameRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGAccruals).SurnameFirstNameRadio
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked12(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Sub SetColumnNumericAction(ByVal target As Object, ByVal value As clGRidActions.ClColumnProperties.ecolNumericActions)
+        DirectCast(target, clGRidActions.ClColumnProperties).NumericAction = value
+    End Sub
+
+    Friend Shared Sub SetColumnVisible9(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, clGRidActions.ClColumnProperties).Visible = value
+    End Sub
 End Class
 End Namespace

@@ -26,7 +26,10 @@ Partial Public Class frmRGBOOTReport
 
     Dim grdsitelists As New SortedList(Of String, ComboBox)
 
+    ' Repeats grdStaff of frmRGBOOTReport.vb (line 11), the designer WithEvents copy that is built.
+#If False Then
     Private Property grdStaff As C1.Win.C1FlexGrid.C1FlexGrid
+#End If
 
 
     Public Sub New()

@@ -13,9 +13,12 @@ Partial Public Class frmRGBOOTReport
 
     Private _payGroupBoxes As SortedList(Of String, ComboBox)
 
+    ' Repeats grdStaff of frmRGBOOTReport.vb (line 11) and SiteList of frmRGBOOTReport.2.vb (line 52), the copies that are built.
+#If False Then
     Private Property grdStaff As c1.C1FlexGrid
 
     Public Property SiteList As SortedList(Of String, clGarviDexSettings)
+#End If
 
 
     Public Sub LoadStaff()

@@ -5,7 +5,10 @@ Namespace WelroDex
 Partial Public Class frmRGBOOTReport
     Inherits frmRGBaseReport
 
+    ' Repeats grdStaff of frmRGBOOTReport.vb (line 11), the designer WithEvents copy that is built.
+#If False Then
     Private Property grdStaff As C1.Win.C1FlexGrid.C1FlexGrid
+#End If
 
     Private Sub OnReportFormLoad(ByVal sender As Object, ByVal e As System.EventArgs)
         Loading = True

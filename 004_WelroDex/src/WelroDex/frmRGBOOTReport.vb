@@ -200,5 +200,12 @@ Partial Public Class frmRGBOOTReport
 
     End Sub
 
+    Friend Shared Function LoadResString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
 End Class
 End Namespace

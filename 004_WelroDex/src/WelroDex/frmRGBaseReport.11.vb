@@ -3,9 +3,15 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits Form
 
+    ' Repeats IsCustom of frmRGBaseReport.3.vb (line 122), the copy that is built.
+#If False Then
     Public Property IsCustom As Boolean
+#End If
 #Region "Public Properties"
+    ' Repeats ReportGrid of frmRGBaseReport.4.vb (line 27), the copy that is built (the grid of ReportGroup).
+#If False Then
     Public Property ReportGrid As C1FlexGrid
+#End If
 #End Region
 #Region "Private Vars"
     Friend WithEvents ReportGroup As FlexGroupControl

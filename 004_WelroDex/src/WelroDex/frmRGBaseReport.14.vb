@@ -4,9 +4,12 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits System.Windows.Forms.Form
 
+    ' Repeats IsCustom and ReportGrid of frmRGBaseReport.3.vb (line 122) and .4.vb (line 27), the copies that are built.
+#If False Then
     Public Property IsCustom As Boolean
 
     Public Property ReportGrid As C1.Win.C1FlexGrid.C1FlexGrid
+#End If
 
 #Region "Custom Reports"
 

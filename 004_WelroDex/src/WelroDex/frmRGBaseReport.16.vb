@@ -6,10 +6,13 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits System.Windows.Forms.Form
 
+    ' Repeats ReportGrid (.4.vb line 27), HideToolStripMenuItem (.2.Designer.vb), UnhideToolStripMenuItem (.3.designer.vb) and ReportGroup (.11.vb line 11), the copies that are built.
+#If False Then
     Friend WithEvents ReportGrid As C1FlexGrid
     Friend WithEvents HideToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents UnhideToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ReportGroup As FlexGroupControl
+#End If
 
 #Region " Menu Action "
 

@@ -5,7 +5,10 @@ Partial Public Class frmRGBaseReport
 
 #Region "Variables"
 
+    ' Repeats ReportGrid of frmRGBaseReport.4.vb (line 27), the copy that is built.
+#If False Then
     Public Property ReportGrid As C1.Win.C1FlexGrid.C1FlexGrid
+#End If
 #End Region
 
 #Region "Form Events"

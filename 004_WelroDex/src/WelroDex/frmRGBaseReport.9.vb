@@ -6,7 +6,10 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits System.Windows.Forms.Form
 
+    ' Repeats ReportGrid of frmRGBaseReport.4.vb (line 27), the copy that is built (the grid of ReportGroup; nothing creates this field).
+#If False Then
     Public WithEvents ReportGrid As C1.Win.C1FlexGrid.C1FlexGrid
+#End If
 
     ''' <summary>
     ''' Wraps the form as a custom data collector on the step, rebuilds the step's tab page from all

@@ -145,6 +145,61 @@ Partial Public Class frmRGBaseReport
 
 #End Region
 
+    Friend Shared Function ResolveObjectByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function _moStrings(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function Run_DramerexSqlCmd(ByVal SqlT As String) As String
+        Return Global.WelroDex.DramerexRestAPI.restModDramerex.Run_DramerexSqlCmd(SqlT)
+    End Function
+
+    Friend Shared Function GetAllowMerging(ByVal target As Object) As C1.Win.C1FlexGrid.AllowMergingEnum
+        Return DirectCast(target, C1.Win.C1FlexGrid.C1FlexGrid).AllowMerging
+    End Function
+
+    Friend Shared Function GetButtonsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).ButtonsPanel
+    End Function
+
+    Friend Shared Function GetDeptRestrictionsItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).tslDeptRestrictions
+    End Function
+
+    Friend Shared Function GetFinishedPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).FinishedPanel
+    End Function
+
+    Friend Shared Function GetGroupGrid(ByVal target As Object) As Object
+        Return DirectCast(target, FlexGroupControl).GroupGrid
+    End Function
+
+    Friend Shared Function GetLandscapeCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).LandscapeCheckBox
+    End Function
+
+    Friend Shared Function GetPrintPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).PrintPanel
+    End Function
+
+    Friend Shared Function GetReportTab(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).ReportTab
+    End Function
+
+    Friend Shared Function GetShrinkToFitCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).ShrinkToFitCheckBox
+    End Function
+
+    Friend Shared Function GetTabControl(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGBaseReport).ReportTab
+    End Function
+
+    Friend Shared Function IsRestrictDepartments(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).RestrictDepartments
+    End Function
 End Class
 
 End Namespace

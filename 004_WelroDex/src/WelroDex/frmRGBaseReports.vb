@@ -4,7 +4,10 @@ Partial Class frmRGBaseReport
 
     'class level declaration for columns action methods
 
+    ' Repeats ReportGrid of frmRGBaseReport.4.vb (line 27), the copy that is built.
+#If False Then
     Public Property ReportGrid As C1.Win.C1FlexGrid.C1FlexGrid
+#End If
 
     ''' <summary>
     ''' Add provided column to the whichmenu drop list so the user can take actions on it

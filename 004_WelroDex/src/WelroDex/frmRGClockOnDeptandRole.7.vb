@@ -3,6 +3,8 @@ Namespace WelroDex
 Partial Public Class frmRGClockOnDeptandRole
     Inherits frmRGBaseReport
 
+    ' Repeats the fields of frmRGClockOnDeptandRole.vb (lines 183-204), the copies that are built.
+#If False Then
     Private _dataUtils As Utils
     Public SRSites As frmRGSiteListSelection
     Public SrPeriodSel As frmRGDateRangeOrPeriodSelection
@@ -10,6 +12,7 @@ Partial Public Class frmRGClockOnDeptandRole
     Public ReportDataTable As DataTable
     Public NotesbySite As SortedList(Of String, SortedList(Of Date, SortedList(Of String, String)))
     Public NotesPerSplit As Boolean
+#End If
 
 
     Public Overrides Function GetData() As DataTable

@@ -203,6 +203,89 @@ Partial Public Class frmRGClockOnDeptandRole
 
     Public NotesPerSplit As Boolean
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function AdjustForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.AdjustForDummySites(siteFiles, value)
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffList As Object, ByVal staffName As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.FindStaffIndex(staffList, staffName, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetGroupAtDate(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return Global.WelroDex.clsSiteFiles.GetGroupAtDate(groups, PeriodStartDate)
+    End Function
+
+    Friend Shared Function GetSiteName(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteName(siteFiles)
+    End Function
+
+    Friend Shared Function GetSiteStaffList(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteStaffList(siteFiles)
+    End Function
+
+    Friend Shared Function GetTimesheetDayByDate(ByVal days As Object, ByVal day As Date) As Object
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetDayByDate(days, day)
+    End Function
+
+    Friend Shared Function GetTimesheetStartDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetStartDate(timesheet)
+    End Function
+
+    Friend Shared Function IsEmployeeInAllowedDepts(ByVal siteFiles As Object, ByVal staff As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsEmployeeInAllowedDepts(siteFiles, staff)
+    End Function
+
+    Friend Shared Function GetClockTimesRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGClockOnDeptandRole).rdClockTimes
+    End Function
+
+    Friend Shared Function GetEndPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpEnd
+    End Function
+
+    Friend Shared Function GetPaidSplitsRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGClockOnDeptandRole).rdPaidSplits
+    End Function
+
+    Friend Shared Function GetPickerValue(ByVal target As Object) As Date
+        Return DirectCast(target, DateTimePicker).Value
+    End Function
+
+    Friend Shared Function GetReportAsSubsitesBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
+    End Function
+
+    Friend Shared Function GetRosterRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGClockOnDeptandRole).rdRoster
+    End Function
+
+    Friend Shared Function GetStartPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpStart
+    End Function
+
+    Friend Shared Function GetSurnameFirstNameRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGClockOnDeptandRole).rdSurnameFirstName
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked4(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Sub SetColumnGroupBy3(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
+    End Sub
+
+    Friend Shared Sub SetColumnNumericAction(ByVal target As Object, ByVal value As clGRidActions.ClColumnProperties.ecolNumericActions)
+        DirectCast(target, clGRidActions.ClColumnProperties).NumericAction = value
+    End Sub
+
+    Friend Shared Sub SetColumnPageBreak3(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, clGRidActions.ClColumnProperties).PageBreak = value
+    End Sub
 End Class
 
 End Namespace

@@ -95,6 +95,18 @@ Public Class frmRGDateRangeOrPeriodSelection
         End Set
     End Property
 
+    ''' <summary>
+    ''' Where the periods come from, as PeriodSource(SkipLoad): form(False) = source.
+    ''' </summary>
+    Default Public Property Item(ByVal SkipLoad As Boolean) As ePeriodSource
+        Get
+            Return PeriodSource(SkipLoad)
+        End Get
+        Set(ByVal value As ePeriodSource)
+            PeriodSource(SkipLoad) = value
+        End Set
+    End Property
+
     Public Property PeriodSource(Optional ByVal SkipLoad As Boolean = False) As ePeriodSource
         Get
             Return m_PeriodSource

@@ -138,6 +138,82 @@ Partial Public Class clsFormWrappers
                 End With
             Next
         End Sub
+
+        Friend Shared Function GetString4(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function GetDateValue(ByVal picker As Object) As Date
+            Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetDateValue(picker)
+        End Function
+
+        Friend Shared Function GetNow() As Date
+            Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetNow()
+        End Function
+
+        Friend Shared Function GetSiteName(ByVal siteFiles As Object) As Object
+            Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteName(siteFiles)
+        End Function
+
+        Friend Shared Function HasRestrictedDepartments(ByVal siteFiles As Object) As Boolean
+            Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.HasRestrictedDepartments(siteFiles)
+        End Function
+
+        Friend Shared Function AdjustForDummySites2(ByVal siteFiles As Object, ByVal value As Object) As Object
+            Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.AdjustForDummySites(siteFiles, value)
+        End Function
+
+        Friend Shared Function GetDobEndPicker(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).dtpdobend
+        End Function
+
+        Friend Shared Function GetDobStartPicker(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).dtpdobstart
+        End Function
+
+        Friend Shared Function GetFirstSurname(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).rdFirstSurname
+        End Function
+
+        Friend Shared Function GetIncludePayrollStaffCheckBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).chkIncludePayrollStaff
+        End Function
+
+        Friend Shared Function GetNonPayrollStaffCheckBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).chkNonPayrollStaff
+        End Function
+
+        Friend Shared Function GetReportAsSubsitesCheckBox2(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
+        End Function
+
+        Friend Shared Function GetRestrictToMainSiteCheckBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).chkRestrictToMainSite
+        End Function
+
+        Friend Shared Function GetShowTerminatedCheckBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).chkShowTerminated
+        End Function
+
+        Friend Shared Function GetStaffCode2(ByVal target As Object) As Object
+            Return DirectCast(target, ObsaTo.Core.StaffListItem).OldStaffCode
+        End Function
+
+        Friend Shared Function GetStartDateEndPicker(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).dtpstartdateend
+        End Function
+
+        Friend Shared Function GetTermDateCheckBox(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements)._chktermdate
+        End Function
+
+        Friend Shared Function GetTermDateEndPicker(ByVal target As Object) As Object
+            Return DirectCast(target, frmRGEntitlements).dtptermdateend
+        End Function
+
+        Friend Shared Function IsChecked(ByVal target As Object) As Boolean
+            Return DirectCast(target, CheckBox).Checked
+        End Function
     End Class
 End Class
 

@@ -85,5 +85,44 @@ Partial Public Class frmRGExceptions
         MyBase.Dispose(disposing)
     End Sub
 
+    Friend Shared Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function AdjustForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.AdjustForDummySites(siteFiles, value)
+    End Function
+
+    Friend Shared Function GetActivePayGroup(ByVal groups As Object, ByVal AtPeriodStartDate As Date) As Object
+        Return Global.CompilerShims.RosterHelpers.GetActivePayGroup(groups, AtPeriodStartDate)
+    End Function
+
+    Friend Shared Function GetSiteStaffList(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteStaffList(siteFiles)
+    End Function
+
+    Friend Shared Function IndexOfRole(ByVal PayGroup As ObsaTo.Core.PayGroup, ByVal RoleName As String, ByVal GroupName As String) As Integer
+        Return Global.WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfRole(PayGroup, RoleName, GroupName)
+    End Function
+
+    Friend Shared Sub SetShowGroups(ByVal groupControl As Object, ByVal Value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetShowGroups(groupControl, Value)
+    End Sub
+
+    Friend Shared Function GetGroupByPeriod(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGExceptions).chkGroupByPeriod
+    End Function
+
+    Friend Shared Function GetReportAsSubsites(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
+    End Function
+
+    Friend Shared Function GetReportGroup5(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGExceptions).ReportGroup
+    End Function
+
+    Friend Shared Sub SetColumnGroupBy6(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
+    End Sub
 End Class
 End Namespace

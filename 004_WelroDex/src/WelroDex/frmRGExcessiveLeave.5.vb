@@ -150,7 +150,7 @@ Namespace WelroDex
 
             ThisSite.Site_PayGroups(Me)
             ThisSite.Site_Accruals_V1(Me, New Date(1900, 1, 1), False)
-            ThisSite.Site_Groups_V1(Me).GroupsAt(Now)
+            ThisSite.Site_Groups_V1(Me).GetPayGroupAt(Now)
 
             For Each ExceedKey As String In ExceedTotalDic.Keys
 

@@ -23,6 +23,9 @@ Partial Public Class clsFormWrappers
         Public Sub New()
         End Sub
 
+        Friend Shared Function LoadResourceString(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
     End Class 'FRGHourlystaffCounts
 
 End Class

@@ -58,5 +58,80 @@ Partial Public Class frmRGLeaveReport
 
     Private _objectsByKey As SortedList(Of String, Object) = New SortedList(Of String, Object)()
 
+    Friend Shared Function ResolveString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffList As Object, ByVal staffName As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.FindStaffIndex(staffList, staffName, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetCurrentTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetDayListCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetDayListCount(target)
+    End Function
+
+    Friend Shared Function GetEndDatePicker(ByVal frm As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetEndDatePicker(frm)
+    End Function
+
+    Friend Shared Function GetReportAsSubsitesCheckBox(ByVal frm As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetReportAsSubsitesCheckBox(frm)
+    End Function
+
+    Friend Shared Function GetRosterStartDate(ByVal rosterItem As Object) As Date
+        Return Global.CompilerShims.RosterHelpers.GetRosterStartDate(rosterItem)
+    End Function
+
+    Friend Shared Function GetSiteGroups(ByVal siteFiles As Object, ByVal frm As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetSiteGroups(siteFiles, frm)
+    End Function
+
+    Friend Shared Function GetSiteName(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteName(siteFiles)
+    End Function
+
+    Friend Shared Function GetSiteStaffList(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteStaffList(siteFiles)
+    End Function
+
+    Friend Shared Function GetStartDatePicker(ByVal frm As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetStartDatePicker(frm)
+    End Function
+
+    Friend Shared Function IsEmployeeInAllowedDepartments(ByVal siteFiles As Object, ByVal staff As Object) As Boolean
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.IsEmployeeInAllowedDepartments(siteFiles, staff)
+    End Function
+
+    Friend Shared Function GetPickerValue(ByVal target As Object) As Date
+        Return DirectCast(target, DateTimePicker).Value
+    End Function
+
+    Friend Shared Function GetShiftListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Shift)).Count
+    End Function
+
+    Friend Shared Function GetShowShiftsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGLeaveReport).chkShowShifts
+    End Function
+
+    Friend Shared Function GetSplitListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Split)).Count
+    End Function
+
+    Friend Shared Function GetSurnameFirstNameRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGLeaveReport).rdSurnameFirstName
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked16(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function IsRadioButtonChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, RadioButton).Checked
+    End Function
 End Class
 End Namespace

@@ -283,5 +283,56 @@ Partial Public Class frmRGMultiSiteTimeSheet
         BudgetSummary = 2
     End Enum
 
+    Friend Shared Function GetIndexedValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Function GetCheckBoxChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
+
+    Friend Shared Function GetIncludeIncompleteTSCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGMultiSiteTimeSheet).chkIncludeIncompleteTS
+    End Function
+
+    Friend Shared Function GetMatchByTextCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGStaffSelection).chkMatchbyText
+    End Function
+
+    Friend Shared Function GetReportGroup7(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGMultiSiteTimeSheet).ReportGroup
+    End Function
+
+    Friend Shared Function GetShowClockTimesCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGMultiSiteTimeSheet).ShowClockTimesCheck
+    End Function
+
+    Friend Shared Function GetShowPaidValuesCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGMultiSiteTimeSheet).ShowPaidValuesCheck
+    End Function
+
+    Friend Shared Function GetShowPayGroupCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGMultiSiteTimeSheet).ShowPayGroupCheck
+    End Function
+
+    Friend Shared Function GetShowRosterShiftsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGMultiSiteTimeSheet).ShowRosterShiftsCheck
+    End Function
+
+    Friend Shared Sub SetShowDateSel(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, frmRGDateRangeOrPeriodSelection).ShowDateSel = value
+    End Sub
+
+    Friend Shared Sub SetShowPeriodSel(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, frmRGDateRangeOrPeriodSelection).ShowPeriodSel = value
+    End Sub
+
+    Friend Shared Sub SetSinglePeriodSelect(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, frmRGDateRangeOrPeriodSelection).SinglePeriodSelect = value
+    End Sub
 End Class
 End Namespace

@@ -59,7 +59,10 @@ Partial Public Class frmRGMultiSiteTimeSheet
     ''' added. ToList gives a resizable list, so it can still grow past four.
     ''' </summary>
     Friend ColumnHeadings2 As List(Of String) = (New String() {"", "", "", ""}).ToList()
+    ' Repeats Viewmode of frmRGMultiSiteTimeSheet.2.vb (line 11), the property copy that is built.
+#If False Then
     Friend ViewMode As eViewMode = eViewMode.Detailed
+#End If
     ''' <summary>
     ''' Shared, so a single reference serves every instance of this form.
     ''' </summary>

@@ -262,5 +262,136 @@ Partial Public Class frmRGReallocatedHours
     End Sub
 
 
+    Friend Shared Function GetTypeHandleFromToken11(ByVal token As Integer) As RuntimeTypeHandle
+        Return Global.Generated.ModuleTokenResolver.GetTypeHandleByToken(token)
+    End Function
+
+    Friend Shared Function LookupText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub ClearStringList(ByVal list As Object)
+        Global.WelroDex.frmMultiSiteTimeSheets.ClearStringList(list)
+    End Sub
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetSiteCustomisedAward(ByVal siteFiles As Object, ByVal ownerForm As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteCustomisedAward(siteFiles, ownerForm)
+    End Function
+
+    Friend Shared Function GetSiteStaffList(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteStaffList(siteFiles)
+    End Function
+
+    Friend Shared Function GetTimesheetStartDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetStartDate(timesheet)
+    End Function
+
+    Friend Shared Function GetUniqueItem(ByVal items As Object, ByVal index As Integer) As Object
+        Return Global.CompilerShims.RosterHelpers.GetUniqueItem(items, index)
+    End Function
+
+    Friend Shared Function IsPayrollMode() As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsPayrollMode()
+    End Function
+
+    Friend Shared Function ParseDate(ByVal a As Object) As Date
+        Return Global.RosterPrinting2.RosterPrintHelper.ParseDate(a)
+    End Function
+
+    Friend Shared Sub SetColumnFormat(ByVal columnProperties As Object, ByVal columnFormat As Object)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetColumnFormat(columnProperties, columnFormat)
+    End Sub
+
+    Friend Shared Sub SetShowGroups(ByVal groupControl As Object, ByVal Value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetShowGroups(groupControl, Value)
+    End Sub
+
+    Friend Shared Function ToStringValue(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToStringValue(text)
+    End Function
+
+    Friend Shared Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
+    End Function
+
+    Friend Shared Function CompareStrings33(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function CopyObjectValue8(ByVal value As Object) As Object
+        Return Global.WelroDex._comodMain.CopyObjectValue(value)
+    End Function
+
+    Friend Shared Function GetColumnDictionaryCount(ByVal target As Object) As Integer
+        Return DirectCast(target, ObsaTo.Core.APIDictionaryList(Of Integer, ObsaTo.Core.Timesheet.Column)).Count
+    End Function
+
+    Friend Shared Function GetEndPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpEnd
+    End Function
+
+    Friend Shared Function GetPickerValue(ByVal target As Object) As Date
+        Return DirectCast(target, DateTimePicker).Value
+    End Function
+
+    Friend Shared Function GetReportGroup18(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGReallocatedHours).ReportGroup
+    End Function
+
+    Friend Shared Function GetSiteListGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).grdSiteList
+    End Function
+
+    Friend Shared Function GetStaffCode(ByVal target As Object) As Object
+        Return DirectCast(target, ObsaTo.Core.StaffListItem).OldStaffCode
+    End Function
+
+    Friend Shared Function GetStartPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpStart
+    End Function
+
+    Friend Shared Function GetStringCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of String)).Count
+    End Function
+
+    Friend Shared Function IsControlVisible(ByVal target As Object) As Boolean
+        Return DirectCast(target, Control).Visible
+    End Function
+
+    Friend Shared Function RoundValue6(ByVal value As Double) As Double
+        Return Global.App.RosterHelpers.RoundValue(value)
+    End Function
+
+    Friend Shared Sub SetColumnGroupBy12(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
+    End Sub
+
+    Friend Shared Sub SetColumnIsPrivate(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, clGRidActions.ClColumnProperties).IsPrivate = value
+    End Sub
+
+    Friend Shared Sub SetColumnNumericAction(ByVal target As Object, ByVal value As clGRidActions.ClColumnProperties.ecolNumericActions)
+        DirectCast(target, clGRidActions.ClColumnProperties).NumericAction = value
+    End Sub
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetRows(ByVal target As Object) As Object
+        Return DirectCast(target, C1FlexGrid).Rows
+    End Function
+
+    Friend Shared Function GetColumnCount2(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of ObsaTo.Core.PayGroup.Column)).Count
+    End Function
 End Class
 End Namespace

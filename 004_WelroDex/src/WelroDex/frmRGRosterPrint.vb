@@ -232,5 +232,64 @@ Partial Public Class frmRGRosterPrint
 
     End Sub
 
+    Friend Shared Function GetLocalizedText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function AdjustForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.AdjustForDummySites(siteFiles, value)
+    End Function
+
+    Friend Shared Function GetReportAsSubsitesCheckBox(ByVal frm As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetReportAsSubsitesCheckBox(frm)
+    End Function
+
+    Friend Shared Function GetStaffRecord(ByVal siteFiles As Object, ByVal staffCode As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetStaffRecord(siteFiles, staffCode)
+    End Function
+
+    Friend Shared Function IsChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.IsChecked(radio)
+    End Function
+
+    Friend Shared Function IsEmployeeInAllowedDepts(ByVal siteFiles As Object, ByVal staff As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsEmployeeInAllowedDepts(siteFiles, staff)
+    End Function
+
+    Friend Shared Sub SetColumnFormat(ByVal columnProperties As Object, ByVal columnFormat As Object)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetColumnFormat(columnProperties, columnFormat)
+    End Sub
+
+    Friend Shared Sub SetIsPrivate(ByVal columnProperties As Object, ByVal value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetIsPrivate(columnProperties, value)
+    End Sub
+
+    Friend Shared Sub SetPageBreak(ByVal columnProperties As Object, ByVal value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetPageBreak(columnProperties, value)
+    End Sub
+
+    Friend Shared Sub SetShowGroups(ByVal groupControl As Object, ByVal Value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetShowGroups(groupControl, Value)
+    End Sub
+
+    Friend Shared Function GetEndPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpEnd
+    End Function
+
+    Friend Shared Function GetReportGroup19(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGRosterPrint).ReportGroup
+    End Function
+
+    Friend Shared Function GetStartPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpStart
+    End Function
+
+    Friend Shared Sub SetAllowSorting(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, FlexGroupControl).AllowSorting = value
+    End Sub
+
+    Friend Shared Sub SetFilterRow14(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, FlexGroupControl).FilterRow = value
+    End Sub
 End Class
 End Namespace

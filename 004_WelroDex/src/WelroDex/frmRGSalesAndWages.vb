@@ -161,5 +161,48 @@ Partial Public Class frmRGSalesAndWages
         Me.Loading = False
     End Sub
 
+    Friend Shared Function GetStringValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetGroupsAt(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGroupsAt(groups, PeriodStartDate)
+    End Function
+
+    Friend Shared Function GetSiteName(ByVal siteFiles As Object) As Object
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.GetSiteName(siteFiles)
+    End Function
+
+    Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
+
+    Friend Shared Sub SetGroupBy(ByVal columnProperties As Object, ByVal value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetGroupBy(columnProperties, value)
+    End Sub
+
+    Friend Shared Sub SetIsPrivate(ByVal columnProperties As Object, ByVal value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetIsPrivate(columnProperties, value)
+    End Sub
+
+    Friend Shared Sub SetShowGroups(ByVal groupControl As Object, ByVal Value As Boolean)
+        Global.WelroDex.frmRGMultiSiteTimeSheet.SetShowGroups(groupControl, Value)
+    End Sub
+
+    Friend Shared Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
+    End Function
+
+    Friend Shared Function GetEndDate(ByVal target As Object) As Date
+        Return DirectCast(target, ObsaTo.Core.Timesheet).EndDate
+    End Function
+
+    Friend Shared Function GetReportGroup21(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSalesAndWages).ReportGroup
+    End Function
+
+    Friend Shared Sub SetRecordSiteCode(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Roster2.RosterRecord).SiteCode = DirectCast(value, Object)
+    End Sub
 End Class
 End Namespace

@@ -167,5 +167,13 @@ Namespace WelroDex
         Friend WithEvents C1Chart2 As C1.Win.C1Chart.C1Chart
         Friend WithEvents C1Chart3 As C1.Win.C1Chart.C1Chart
         Friend WithEvents C1Chart4 As C1.Win.C1Chart.C1Chart
+
+        Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function GetTimesheetEndDate(ByVal timesheet As Object) As Date
+            Return Global.WelroDex.clsSiteFiles.GetTimesheetEndDate(timesheet)
+        End Function
     End Class
 End Namespace

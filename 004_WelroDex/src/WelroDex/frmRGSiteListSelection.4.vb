@@ -21,6 +21,15 @@ Partial Public Class frmRGSiteListSelection
         Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' The number of sites selected, as SelectedSitesListCount(JustCheck): form(False).
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal JustCheck As Boolean) As Integer
+        Get
+            Return SelectedSitesListCount(JustCheck)
+        End Get
+    End Property
+
     Public ReadOnly Property SelectedSitesListCount(Optional ByVal JustCheck As Boolean = False) As Integer
         Get
             If grdSiteList.Cols.IndexOf(StringTable.StringTable.GetMessageText(320574)) >= 0 Then

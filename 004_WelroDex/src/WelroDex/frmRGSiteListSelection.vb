@@ -33,5 +33,88 @@ Partial Public Class frmRGSiteListSelection
     Private SubmittedCellStyle As C1.Win.C1FlexGrid.CellStyle
     Private ProcessedCellStyle As C1.Win.C1FlexGrid.CellStyle
 
+    Friend Shared Function GetResourceByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetGridCell(ByVal grid As Object, ByVal row As Integer, ByVal col As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGridCell(grid, row, col)
+    End Function
+
+    Friend Shared Function GetListViewItemCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetListViewItemCount(target)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function ToLowerText(ByVal text As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ToLowerText(text)
+    End Function
+
+    Friend Shared Function TrimText(ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.TrimText(text)
+    End Function
+
+    Friend Shared Function GetBtnClear(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).btnClear
+    End Function
+
+    Friend Shared Function GetChkReportAsSubsites(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
+    End Function
+
+    Friend Shared Function GetChkStatesToggle(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkstatestoggle
+    End Function
+
+    Friend Shared Function GetChkToggle(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkToggle
+    End Function
+
+    Friend Shared Function GetChkToggleAllBatches(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkToggleAllBatches
+    End Function
+
+    Friend Shared Function GetChkToggleReportGroups(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).chkToggleReportGroups
+    End Function
+
+    Friend Shared Function GetDtTsEndDate(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).dtTsEndDate
+    End Function
+
+    Friend Shared Function GetListItems(ByVal target As Object) As Object
+        Return DirectCast(target, ListView).Items
+    End Function
+
+    Friend Shared Function GetLvReportGroups(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection)._lvReportGroups
+    End Function
+
+    Friend Shared Function GetLvwBatches(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection)._lvwbatches
+    End Function
+
+    Friend Shared Function GetLvwStates(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection)._lvwstates
+    End Function
+
+    Friend Shared Function GetTxtFilter(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).txtfilter
+    End Function
+
+    Friend Shared Function GetUcbyTsControl(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).ucbyTS
+    End Function
+
+    Friend Shared Function GetUcGBBatches(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).ucGBBatches
+    End Function
+
+    Friend Shared Sub SetItemChecked(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, ListViewItem).Checked = value
+    End Sub
 End Class
 End Namespace

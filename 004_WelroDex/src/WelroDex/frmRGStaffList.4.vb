@@ -3,7 +3,10 @@ Namespace WelroDex
 Partial Public Class frmRGStaffList
     Inherits frmRGBaseReport
 
+    ' Repeats ReportType of frmRGStaffList.2.vb (line 8), the copy that is built.
+#If False Then
     Public Property ReportType As eReportType
+#End If
 
     ''' <summary>
     ''' Builds this employee's rows and adds them to StaffDataTable. A Qualifications report gives

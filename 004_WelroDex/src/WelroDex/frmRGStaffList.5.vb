@@ -8,7 +8,10 @@ Partial Public Class frmRGStaffList
 
 #Region "Declarations"
 
+    ' Repeats ReportType of frmRGStaffList.2.vb (line 8), the copy that is built.
+#If False Then
     Public Property ReportType As eReportType
+#End If
 
 #End Region
 

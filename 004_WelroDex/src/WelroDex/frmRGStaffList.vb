@@ -102,5 +102,12 @@ Partial Public Class frmRGStaffList
         MyBase.Dispose(disposing)
     End Sub
 
+    Friend Shared Function GetLocalizedText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function AdjustForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.AdjustForDummySites(siteFiles, value)
+    End Function
 End Class
 End Namespace

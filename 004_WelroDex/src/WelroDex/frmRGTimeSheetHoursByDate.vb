@@ -75,5 +75,8 @@ Partial Public Class frmRGTimeSheetHoursByDate
         MyBase.Dispose(disposing)
     End Sub
 
+    Friend Shared Function LookupValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

@@ -127,7 +127,7 @@ Partial Public Class frmSMSSend
             Next
 
             ' A staff member is kept if any of their departments is among the selected ones.
-            If Global.Roster.Comparison.RosterComparison.HasCommonItems(DeptList, IncludeList) Then
+            If Global.RosterComparisons.RosterComparison.HasCommonItems(DeptList, IncludeList) Then
                 ReturnVar = True
             Else
                 ReturnVar = False

@@ -491,5 +491,36 @@ Partial Public Class frmSMSSend
         Return DirectCast(target, clAccess).AllDepartmentsAccessible()
     End Function
 
+    Friend Shared Function GetResourceObject(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetDeptsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSMSSend).pnlDepts
+    End Function
+
+    Friend Shared Function GetInstructLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSMSSend).lblInstruct
+    End Function
+
+    Friend Shared Function GetMainListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmSMSSend).lvwMain
+    End Function
+
+    Friend Shared Function GetMessagePanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSMSSend).pnlMessage
+    End Function
+
+    Friend Shared Function GetMessageTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSMSSend).txtMessage
+    End Function
+
+    Friend Shared Function GetRosterCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmSMSSend).cboRoster
+    End Function
+
+    Friend Shared Function GetRosterPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSMSSend).pnlRoster
+    End Function
 End Class
 End Namespace

@@ -6,7 +6,7 @@ Imports WelroDex.StaffUtilsv2_0
 Imports WelroDex.Cloud.Session
 Imports MessageDialogs
 Imports RosterSync2
-Imports Roster.Comparison
+Imports RosterComparisons
 
 Namespace WelroDex
 Public Class frmSSStaffExceptions

@@ -36,5 +36,68 @@ Partial Public Class frmSalesSettings
         End Try
     End Sub
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetCurrentUnitsListBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).lbCurrentUnits
+    End Function
+
+    Friend Shared Function GetDefaultDeptCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).cmbDefaultDept
+    End Function
+
+    Friend Shared Function GetDeptToLinkComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).cmbDepttoLink
+    End Function
+
+    Friend Shared Function GetPosUnitTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).txtPosUnit
+    End Function
+
+    Friend Shared Function GetSalesTypeComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).cbSalesType
+    End Function
+
+    Friend Shared Sub SetComboSelectedItem2(ByVal target As Object, ByVal item As Object)
+        Global.WelroDex.frmSMSSend.SetComboSelectedItem(target, item)
+    End Sub
+
+    Friend Shared Function GetClientIdLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).lblClientID
+    End Function
+
+    Friend Shared Function GetClientIdTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).txtClientID
+    End Function
+
+    Friend Shared Function GetClientSecretLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).lblClientSecret
+    End Function
+
+    Friend Shared Function GetDeptsControl(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).tcDepts
+    End Function
+
+    Friend Shared Function GetMyobPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).pnlMYOB
+    End Function
+
+    Friend Shared Function GetPharmacyCodeLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).lblPharmacyCode
+    End Function
+
+    Friend Shared Function GetPharmacyCodeTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).txtPharmacyCode
+    End Function
+
+    Friend Shared Function GetRalderexPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).pnlRalderex
+    End Function
+
+    Friend Shared Function GetSecretTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSalesSettings).txtSecret
+    End Function
 End Class
 End Namespace

@@ -97,5 +97,97 @@ Partial Class frmSettingsDB
 
     Public mPayrollFormat As enmPayrollFormat
     Public mMappings As clGlobalSettings
+
+    Friend Shared Function LookUpById(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub CloseForm(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
+    Friend Shared Function GetByRoleRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).ByRoleRadioButton
+    End Function
+
+    Friend Shared Function GetEnableServiceItemsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).EnableServiceItemsCheckBox
+    End Function
+
+    Friend Shared Function GetEnableSuppliersCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).chkEnableSuppliers
+    End Function
+
+    Friend Shared Function GetEnterpriseRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).EnterpriseRadioButton
+    End Function
+
+    Friend Shared Function GetJobCostingCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).JobCostingCheck
+    End Function
+
+    Friend Shared Function GetMaxTimeoutUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).updMaxTimeoutMYOB
+    End Function
+
+    Friend Shared Function GetMyobEmail(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).MyMYOBEmail
+    End Function
+
+    Friend Shared Function GetMyobIpBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).txtMYOBIP
+    End Function
+
+    Friend Shared Function GetMyobIpGroup(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).chkMYOBIP
+    End Function
+
+    Friend Shared Function GetMyobPassword(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).MyMYOBPassword
+    End Function
+
+    Friend Shared Function GetPremierConnectType(ByVal target As Object) As Object
+        Return DirectCast(target, clGlobalSettings.MyobSettings).PremierConnectType
+    End Function
+
+    Friend Shared Function GetPremierRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).PremierRadioButton
+    End Function
+
+    Friend Shared Function GetPromptCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).PromptCheckBox
+    End Function
+
+    Friend Shared Function GetRegFixButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).RegFixButton
+    End Function
+
+    Friend Shared Function GetStoresGroup(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).StoresGroup
+    End Function
+
+    Friend Shared Function GetTimesheetColOrderButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).btnTimesheetColOrder
+    End Function
+
+    Friend Shared Function GetTranslateButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).TranslateButton
+    End Function
+
+    Friend Shared Function GetUserIdBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).txtUserID
+    End Function
+
+    Friend Shared Function GetXeroFullManualCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).XeroFullManualCheckBox
+    End Function
+
+    Friend Shared Function GetNoUpdateRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).radNoUpdate
+    End Function
+
+    Friend Shared Function GetUpdateHourlyRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDB).radUpdateHourly
+    End Function
 End Class
 End Namespace

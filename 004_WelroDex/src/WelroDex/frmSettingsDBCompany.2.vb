@@ -41,6 +41,13 @@ Partial Public Class frmSettingsDBCompany
     Dim reckonLinkLabel As String = "Reckon"
 
     ''' <summary>
+    ''' For the new-look form built on this one, which sets the fields itself.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
     ''' InitializeComponent must run first so the controls exist before Initialise runs. Initialise
     ''' is skipped inside the designer, so the form can be opened there without the runtime
     ''' arguments.

@@ -29,5 +29,49 @@ Partial Public Class frmSettingsDBCompany
             MyBase.Dispose(disposing)
         End Try
     End Sub
+
+    Friend Shared Function LookupResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function StartProcess(ByVal fileName As Object) As Object
+        Return Global.WelroDex.Xero.modXero.StartProcess(fileName)
+    End Function
+
+    Friend Shared Function GetAuthSecretBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).txtAuthSecret
+    End Function
+
+    Friend Shared Function GetAuthStoreIdBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).txtAuthStoreID
+    End Function
+
+    Friend Shared Function GetCloudFileCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).cboCloudFile
+    End Function
+
+    Friend Shared Function GetCoFileLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).lblCoFile
+    End Function
+
+    Friend Shared Function GetCompanyUrlBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).txtCompanyURL
+    End Function
+
+    Friend Shared Function GetJobNumberBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).txtJobNumber
+    End Function
+
+    Friend Shared Function GetJobNumberCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).chkJobNumber
+    End Function
+
+    Friend Shared Function GetLocationBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).txtLocation
+    End Function
+
+    Friend Shared Function GetXeroAuthButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmSettingsDBCompany).btnXeroSingleAuth
+    End Function
 End Class
 End Namespace

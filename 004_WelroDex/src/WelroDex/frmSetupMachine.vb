@@ -115,7 +115,7 @@ Public Class frmSetupMachine
       lngLocID = CType(Me.cboExist.SelectedItem, ComboItem).LocationId
       ' The location ID is kept unchanged only when an END_USER reinstalls the location they are
       ' already on.
-      If lngLocID <> _comodFiles.Loc.APILocId OrElse _comodFiles.Access.UserType <> SecurityUtilsv2_0.UserType.END_USER Then
+      If lngLocID <> _comodFiles.AppCredentials.APILocId OrElse _comodFiles.Access.UserType <> SecurityUtilsv2_0.UserType.END_USER Then
         Me.retLoc.APILocId = lngLocID
       End If
       lbCreate = False
@@ -230,7 +230,7 @@ Public Class frmSetupMachine
       ' The MFA prompt is skipped when the last token obtained was for this same user. A token
       ' already stored for the user is reused with its expiry instead of prompting.
       If gsLastMFATokenWasFor <> lsMFAUser Then
-        lsToken = If(_comodFiles.Loc IsNot Nothing, _comodFiles.Loc(lsMFAUser).Token, "")
+        lsToken = If(_comodFiles.AppCredentials IsNot Nothing, _comodFiles.AppCredentials(lsMFAUser).Token, "")
         If lsToken = "" Then
           Dim loMFA As New frmNewLookMFA(lsMFAUser, lsMFAKey, False)
           loMFA.ShowDialog(Me)
@@ -239,7 +239,7 @@ Public Class frmSetupMachine
           ' ask for MFA a second time.
           gsLastMFATokenWasFor = lsMFAUser
         Else
-          BridaToAPIv2_0.SetMFAToken(lsToken, _comodFiles.Loc(lsMFAUser).UTCExpiry)
+          BridaToAPIv2_0.SetMFAToken(lsToken, _comodFiles.AppCredentials(lsMFAUser).UTCExpiry)
         End If
       End If
     ElseIf lbMFASetup AndAlso Not lbMFA Then
@@ -258,14 +258,14 @@ Public Class frmSetupMachine
     ' With no extra sites there is nothing to choose, so the main login's credentials are used
     ' without a prompt.
     If _comodFiles.Access.Sites.Count = 0 Then
-      sAPIUsername = _comodFiles.Loc.Username
-      sAPIKey = _comodFiles.Loc.APIKey
-      sAPISecret = _comodFiles.Loc.APISecret
+      sAPIUsername = _comodFiles.AppCredentials.Username
+      sAPIKey = _comodFiles.AppCredentials.APIKey
+      sAPISecret = _comodFiles.AppCredentials.APISecret
     Else
       loSites = New List(Of frmSelectSite.clSite)
       ' Only END_USER accounts are offered the main login as a site choice.
       If _comodFiles.Access.UserType = SecurityUtilsv2_0.UserType.END_USER Then
-        loSites.Add(New frmSelectSite.clSite(_comodFiles.Access.MainSiteName, 0, _comodFiles.Loc.Username))
+        loSites.Add(New frmSelectSite.clSite(_comodFiles.Access.MainSiteName, 0, _comodFiles.AppCredentials.Username))
       End If
       lngSites = _comodFiles.Access.Sites.Count - 1
       For lngS = 0 To lngSites
@@ -289,9 +289,9 @@ Public Class frmSetupMachine
       ' 1) relies on that offset. For example, picking the second extra site gives 2 and reads
       ' Sites(1).
       If lngSelected = 0 Then
-        sAPIUsername = _comodFiles.Loc.Username
-        sAPIKey = _comodFiles.Loc.APIKey
-        sAPISecret = _comodFiles.Loc.APISecret
+        sAPIUsername = _comodFiles.AppCredentials.Username
+        sAPIKey = _comodFiles.AppCredentials.APIKey
+        sAPISecret = _comodFiles.AppCredentials.APISecret
       Else
         sAPIUsername = _comodFiles.Access.Sites(lngSelected - 1).Username
         sAPIKey = _comodFiles.Access.Sites(lngSelected - 1).APIKey

@@ -117,5 +117,9 @@ Partial Public Class frmSimpleSalonIntegration
             MyBase.Dispose(disposing)
         End Try
     End Sub
+
+    Friend Shared Function GetIndexedValue(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

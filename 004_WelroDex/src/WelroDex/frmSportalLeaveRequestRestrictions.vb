@@ -67,5 +67,96 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         End Try
     End Sub
 
+    Friend Shared Function ResolveIndexedObject(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function FindColumnIndex(ByVal columns As Object, ByVal name As Object) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.FindColumnIndex(columns, name)
+    End Function
+
+    Friend Shared Function GetColumnByName(ByVal columns As Object, ByVal name As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetColumnByName(columns, name)
+    End Function
+
+    Friend Shared Function GetColumnIndex(ByVal column As Object) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.GetColumnIndex(column)
+    End Function
+
+    Friend Shared Function GetGridCellValue(ByVal grid As Object, ByVal row As Integer, ByVal columnName As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetGridCellValue(grid, row, columnName)
+    End Function
+
+    Friend Shared Function GetNumericValue(ByVal a As Object) As Decimal
+        Return Global.WelroDex.frmNewLookSettingsRoster.GetNumericValue(a)
+    End Function
+
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
+    End Function
+
+    Friend Shared Function IsDebuggerAttached() As Boolean
+        Return Global.WelroDex.frmNewLookSettingsRoster.IsDebuggerAttached()
+    End Function
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Function GetCboShowOnCal(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).cboShowOnCal
+    End Function
+
+    Friend Shared Function GetChkUseDeptEmails(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).chkUseDeptEmails
+    End Function
+
+    Friend Shared Function GetChkUseDeptLimits(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).chkUseDeptLimits
+    End Function
+
+    Friend Shared Function GetCkHideUnhideNtBookable(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).ckHideUnhideNtBookable
+    End Function
+
+    Friend Shared Function GetCmbPayGroup(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).cmbPayGroup
+    End Function
+
+    Friend Shared Function GetCmbWeekendActions(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).cmbWeekendActions
+    End Function
+
+    Friend Shared Function GetGrdCapExclusions(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).grdCapExclusions
+    End Function
+
+    Friend Shared Function GetGridCols(ByVal target As Object) As Object
+        Return DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).Cols
+    End Function
+
+    Friend Shared Function GetTxtLeaveEmail(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).txtLeaveEmail
+    End Function
+
+    Friend Shared Function GetUpdMaxPerDay(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).updMaxPerDay
+    End Function
+
+    Friend Shared Function GetUserName(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).UserName
+    End Function
+
+    Friend Shared Function ToUpperText2(ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.ToUpperText(text)
+    End Function
 End Class
 End Namespace

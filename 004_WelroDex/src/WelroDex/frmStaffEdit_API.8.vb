@@ -49,7 +49,7 @@ Partial Public Class frmStaffEdit_API
 
         End Try
 
-        iGroup = mpayUse.IndexOf(Me.cboPayGroup.Text)
+        iGroup = mpayUse.IndexOfGroup(Me.cboPayGroup.Text)
         If iGroup <> -1 Then
             ' populate the accruals tab with all accruals for the appropriate group
             strAccruals = mpayUse.AccrualsForGroup(cboPayGroup.Text)

@@ -248,5 +248,820 @@ Partial Public Class frmStaffEdit_API
     Friend Shared Instance As frmStaffEdit_API
 #End Region
 
+    Friend Shared Function DoGeneralRes(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetTypeHandleFromToken(ByVal token As Integer) As RuntimeTypeHandle
+        Return Global.Generated.ModuleTokenResolver.GetTypeHandleByToken(token)
+    End Function
+
+    Friend Shared Function ResolveControlIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function AddComboItem(ByVal target As Object, ByVal item As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.AddComboItem(target, item)
+    End Function
+
+    Friend Shared Function AddListViewItem(ByVal items As Object, ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.AddListViewItem(items, text)
+    End Function
+
+    Friend Shared Sub ClearComboItems(ByVal target As Object)
+        Global.WelroDex.frmSMSSend.ClearComboItems(target)
+    End Sub
+
+    Friend Shared Sub ClearListViewItems(ByVal target As Object)
+        Global.WelroDex.frmSMSSend.ClearListViewItems(target)
+    End Sub
+
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function FindPayLevelIndex(ByVal payLevels As Object, ByVal awardName As Object, ByVal levelName As Object, ByVal siteId As Object) As Integer
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.FindPayLevelIndex(payLevels, awardName, levelName, siteId)
+    End Function
+
+    Friend Shared Function GetCellTag(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetCellTag(a)
+    End Function
+
+    Friend Shared Function GetCellValue(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetCellValue(a)
+    End Function
+
+    Friend Shared Function GetComboItems(ByVal target As Object) As Object
+        Return Global.WelroDex.frmLorvoNoConfig.GetComboItems(target)
+    End Function
+
+    Friend Shared Function GetControlControls(ByVal target As Object) As Object
+        Return Global.App.RosterSelection.DayGroupForm.GetControlControls(target)
+    End Function
+
+    Friend Shared Function GetControlVisible(ByVal target As Object) As Boolean
+        Return Global.WelroDex.frmSMSSend.GetControlVisible(target)
+    End Function
+
+    Friend Shared Function GetDepartmentCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetDepartmentCount(a)
+    End Function
+
+    Friend Shared Function GetGridColumnAt(ByVal a As Object, ByVal b As Integer) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetGridColumnAt(a, b)
+    End Function
+
+    Friend Shared Function GetGridColumns(ByVal grid As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.GetGridColumns(grid)
+    End Function
+
+    Friend Shared Function GetGridRowCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetGridRowCount(a)
+    End Function
+
+    Friend Shared Function GetGridRows(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetGridRows(a)
+    End Function
+
+    Friend Shared Function GetGroupAtDate(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return Global.WelroDex.clsSiteFiles.GetGroupAtDate(groups, PeriodStartDate)
+    End Function
+
+    Friend Shared Function GetListViewItem(ByVal a As Object, ByVal b As Integer) As Object
+        Return Global.WelroDex.frmNewLookSettingsRoster.GetListViewItem(a, b)
+    End Function
+
+    Friend Shared Function GetListViewItemCount(ByVal target As Object) As Integer
+        Return Global.WelroDex.frmSMSSend.GetListViewItemCount(target)
+    End Function
+
+    Friend Shared Function GetListViewItems(ByVal list As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetListViewItems(list)
+    End Function
+
+    Friend Shared Function GetListViewItemTag(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetListViewItemTag(a)
+    End Function
+
+    Friend Shared Function GetListViewSubItems(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetListViewSubItems(a)
+    End Function
+
+    Friend Shared Function GetRowCells(ByVal a As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetRowCells(a)
+    End Function
+
+    Friend Shared Function GetSiteCount(ByVal sites As Object) As Integer
+        Return Global.App.RosterHelpers.GetSiteCount(sites)
+    End Function
+
+    Friend Shared Function GetTextBoxText(ByVal target As Object) As Object
+        Return Global.WelroDex.frmSMSSend.GetTextBoxText(target)
+    End Function
+
+    Friend Shared Function IntToString(ByVal value As Integer) As Object
+        Return Global.WelroDex.Xero.modXero.IntToString(value)
+    End Function
+
+    Friend Shared Function IsPayrollMode() As Boolean
+        Return Global.Availability.Dialogs.AvailabilityForm.IsPayrollMode()
+    End Function
+
+    Friend Shared Function LongToString(ByVal value As Long) As Object
+        Return Global.WelroDex.Xero.modXero.LongToString(value)
+    End Function
+
+    Friend Shared Function ResolveTypeFromHandle(ByVal handle As RuntimeTypeHandle) As Type
+        Return Global.Availability.Dialogs.AvailabilityForm.ResolveTypeFromHandle(handle)
+    End Function
+
+    Friend Shared Sub SetBandTag(ByVal a As Object, ByVal b As Object)
+        Global.RosterPrinting2.RosterPrintHelper.SetBandTag(a, b)
+    End Sub
+
+    Friend Shared Sub SetButtonText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
+    End Sub
+
+    Friend Shared Sub SetCheckBoxChecked(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetCheckBoxChecked(target, value)
+    End Sub
+
+    Friend Shared Sub SetColumnWidth(ByVal a As Object, ByVal b As Integer)
+        Global.RosterPrinting2.RosterPrintHelper.SetColumnWidth(a, b)
+    End Sub
+
+    Friend Shared Sub SetComboSelectedIndex(ByVal comboBox As Object, ByVal index As Integer)
+        Global.Availability.Dialogs.AvailabilityForm.SetComboSelectedIndex(comboBox, index)
+    End Sub
+
+    Friend Shared Sub SetComboSelectedItem(ByVal target As Object, ByVal item As Object)
+        Global.WelroDex.frmSMSSend.SetComboSelectedItem(target, item)
+    End Sub
+
+    Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
+    End Sub
+
+    Friend Shared Sub SetControlTop(ByVal control As Object, ByVal top As Integer)
+        Global.WelroDex.Xero.modXero.SetControlTop(control, top)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetDateTimePickerValue(ByVal a As Object, ByVal b As Date)
+        Global.WelroDex.frmNewLookSettingsLeave.SetDateTimePickerValue(a, b)
+    End Sub
+
+    Friend Shared Sub SetFormText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmMultiSiteTimeSheets.SetFormText(target, value)
+    End Sub
+
+    Friend Shared Sub SetLabelText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetLabelText(target, value)
+    End Sub
+
+    Friend Shared Sub SetListViewItemChecked(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmSMSSend.SetListViewItemChecked(target, value)
+    End Sub
+
+    Friend Shared Sub SetListViewItemTag(ByVal a As Object, ByVal b As Object)
+        Global.RosterPrinting2.RosterPrintHelper.SetListViewItemTag(a, b)
+    End Sub
+
+    Friend Shared Sub SetNumericValue(ByVal a As Object, ByVal b As Decimal)
+        Global.WelroDex.frmNewLookSettingsLeave.SetNumericValue(a, b)
+    End Sub
+
+    Friend Shared Sub SetRowColVisible(ByVal rowCol As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetRowColVisible(rowCol, visible)
+    End Sub
+
+    Friend Shared Sub SetTabIndex(ByVal control As Object, ByVal value As Integer)
+        Global.WelroDex.frmImportAccruals.SetTabIndex(control, value)
+    End Sub
+
+    Friend Shared Sub SetTextBoxText(ByVal textBox As Object, ByVal text As Object)
+        Global.WelroDex.Xero.modXero.SetTextBoxText(textBox, text)
+    End Sub
+
+    Friend Shared Function ToLowerText(ByVal text As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ToLowerText(text)
+    End Function
+
+    Friend Shared Function ToStringValue(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToStringValue(text)
+    End Function
+
+    Friend Shared Function WasStaffTerminatedBefore(ByVal a As Object, ByVal BeforeDate As Date) As Boolean
+        Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.WasStaffTerminatedBefore(a, BeforeDate)
+    End Function
+
+    Friend Shared Function FocusControl2(ByVal a As Object) As Boolean
+        Return Global.WelroDex.frmNewLookSettingsRoster.FocusControl(a)
+    End Function
+
+    Friend Shared Function GetAccrualsListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).lvwAccruals
+    End Function
+
+    Friend Shared Function GetAccrualsTab(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).AccrualsTab
+    End Function
+
+    Friend Shared Function GetAddQualificationButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).AddQualificationButton
+    End Function
+
+    Friend Shared Function GetAdjustButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).AdjustButton
+    End Function
+
+    Friend Shared Function GetAlwaysShowOnEndOfDayCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).AlwaysShowOnEndOfDayCheck
+    End Function
+
+    Friend Shared Function GetAutoPayCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkAutoPay
+    End Function
+
+    Friend Shared Function GetBtnCancel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).btnCancel
+    End Function
+
+    Friend Shared Function GetBtnEditOnboard(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).btnEditOnboard
+    End Function
+
+    Friend Shared Function GetCboPayGroup(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).cboPayGroup
+    End Function
+
+    Friend Shared Function GetCboStore(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).cboStore
+    End Function
+
+    Friend Shared Function GetCellStyleFocus(ByVal target As Object) As Object
+        Return DirectCast(target, C1.Win.C1FlexGrid.CellStyleCollection).Focus
+    End Function
+
+    Friend Shared Function GetCheckBoxChecked(ByVal target As Object) As Boolean
+        Return DirectCast(target, CheckBox).Checked
+    End Function
+
+    Friend Shared Function GetChkEnableServiceItemsPerEmp(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkEnableServiceItemsPerEmp
+    End Function
+
+    Friend Shared Function GetChkManualHours(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkManualHours
+    End Function
+
+    Friend Shared Function GetChkMobile(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkMobile
+    End Function
+
+    Friend Shared Function GetChkNewMobileApp(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkNewMobileApp
+    End Function
+
+    Friend Shared Function GetChkOnboardThisEmployee(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOnboardThisEmployee
+    End Function
+
+    Friend Shared Function GetChkOverrideEmailSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideEmailSet
+    End Function
+
+    Friend Shared Function GetChkOverrideExcludeFromBudgetsSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideExcludeFromBudgetsSet
+    End Function
+
+    Friend Shared Function GetChkOverrideHideFromNonAdminSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideHideFromNonAdminSet
+    End Function
+
+    Friend Shared Function GetChkOverrideHideOnClockListSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideHideOnClockListSet
+    End Function
+
+    Friend Shared Function GetChkOverrideLimitHoursSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideLimitHoursSet
+    End Function
+
+    Friend Shared Function GetChkOverrideMinHoursSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideMinHoursSet
+    End Function
+
+    Friend Shared Function GetChkOverrideMobileSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideMobileSet
+    End Function
+
+    Friend Shared Function GetChkTerminate(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkTerminate
+    End Function
+
+    Friend Shared Function GetCmbGender(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).cmbgender
+    End Function
+
+    Friend Shared Function GetColumnComboList(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid.columnInfo).ComboList
+    End Function
+
+    Friend Shared Function GetContactCount(ByVal target As Object) As Integer
+        Return DirectCast(target, APIIDList(Of Contact)).Count
+    End Function
+
+    Friend Shared Function GetContactEmail(ByVal target As Object) As Object
+        Return DirectCast(target, OnBoardingConfig.OnBoardingContactInfo).ContactEmail
+    End Function
+
+    Friend Shared Function GetContactInfoTab(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).ContactInfoTab
+    End Function
+
+    Friend Shared Function GetContactPhoneTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).EmpContactPhoneTextBox
+    End Function
+
+    Friend Shared Function GetContactRelationshipTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtempContactRelationship
+    End Function
+
+    Friend Shared Function GetContractedHoursCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).ContractedHoursCheck
+    End Function
+
+    Friend Shared Function GetContractorCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).chkContractor
+    End Function
+
+    Friend Shared Function GetCostCentreCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).CostCentreCombo
+    End Function
+
+    Friend Shared Function GetCostCentreLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).CostCentreLabel
+    End Function
+
+    Friend Shared Function GetCreateTsAsSupplierCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).CreateTsAsSupplierCheck
+    End Function
+
+    Friend Shared Function GetDepartmentCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).DepartmentCombo
+    End Function
+
+    Friend Shared Function GetDepartmentLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).DepartmentLabel
+    End Function
+
+    Friend Shared Function GetDgvAllow(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).dgvAllow
+    End Function
+
+    Friend Shared Function GetDteStart(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).dteStart
+    End Function
+
+    Friend Shared Function GetDtpTerminate(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).dtpTerminate
+    End Function
+
+    Friend Shared Function GetEmailLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).EmailLabel
+    End Function
+
+    Friend Shared Function GetEntitlementsListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).EntitlementsListView
+    End Function
+
+    Friend Shared Function GetExcludeFromBudgetsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).ExcludeFromBudgetsCheck
+    End Function
+
+    Friend Shared Function GetExcludeFromOnboardingCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).ExcludeFromOnboardingCheck
+    End Function
+
+    Friend Shared Function GetExportedForPayrollLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).ExportedForPayrollLabel
+    End Function
+
+    Friend Shared Function GetFlareBasisLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).FlareBasisLabel
+    End Function
+
+    Friend Shared Function GetFlareStatusCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).FlareStatusCombo
+    End Function
+
+    Friend Shared Function GetFormText(ByVal target As Object) As Object
+        Return DirectCast(target, Form).Text
+    End Function
+
+    Friend Shared Function GetHideFromNonAdminCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).HideFromNonAdminCheck
+    End Function
+
+    Friend Shared Function GetHideOnClockListCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).HideOnClockListCheck
+    End Function
+
+    Friend Shared Function GetHideOnEndOfDayCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).HideOnEndOfDayCheck
+    End Function
+
+    Friend Shared Function GetHideOnPayrollCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).HideOnPayrollCheck
+    End Function
+
+    Friend Shared Function GetHideOnPrintedRosterCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).HideOnPrintedRosterCheck
+    End Function
+
+    Friend Shared Function GetHideOnTimesheetCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).HideOnTimesheetCheck
+    End Function
+
+    Friend Shared Function GetLabel2(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).Label2
+    End Function
+
+    Friend Shared Function GetLabelText(ByVal target As Object) As Object
+        Return DirectCast(target, Label).Text
+    End Function
+
+    Friend Shared Function GetLblDisplayName(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).lblDisplayName
+    End Function
+
+    Friend Shared Function GetLblFirstName(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).lblFirstName
+    End Function
+
+    Friend Shared Function GetLblFlareId(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).lblFlareID
+    End Function
+
+    Friend Shared Function GetLblStore(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).lblStore
+    End Function
+
+    Friend Shared Function GetLblSurname(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).lblSurname
+    End Function
+
+    Friend Shared Function GetLeaveTemplateTab(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).LeaveTemplateTab
+    End Function
+
+    Friend Shared Function GetLimitHoursCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).LimitHoursCheck
+    End Function
+
+    Friend Shared Function GetLimitHoursLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).LimitHoursLabel
+    End Function
+
+    Friend Shared Function GetLocationsListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).LocationsListView
+    End Function
+
+    Friend Shared Function GetMainSiteName(ByVal target As Object) As Object
+        Return DirectCast(target, SiteDetail).MainSiteName
+    End Function
+
+    Friend Shared Function GetMainTabControl(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).MainTabControl
+    End Function
+
+    Friend Shared Function GetManualHoursButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).ManualHoursButton
+    End Function
+
+    Friend Shared Function GetMobileClientBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtMobileClient
+    End Function
+
+    Friend Shared Function GetMobileClockinWithApp(ByVal target As Object) As Object
+        Return DirectCast(target, cls_v2_SiteStaffLink).MobileClockinWithApp
+    End Function
+
+    Friend Shared Function GetMobileEmailButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).MobileEmailButton
+    End Function
+
+    Friend Shared Function GetMobilePasswordBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtMobilePassword
+    End Function
+
+    Friend Shared Function GetMobileUrlLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).MobileUrlLabel
+    End Function
+
+    Friend Shared Function GetMobileUsernameBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtMobileUsername
+    End Function
+
+    Friend Shared Function GetNotesTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).NotesTextBox
+    End Function
+
+    Friend Shared Function GetOtherStoresListView(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).OtherStoresListView
+    End Function
+
+    Friend Shared Function GetOverrideCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).OverrideCheck
+    End Function
+
+    Friend Shared Function GetOverrideHideFromNonAdminCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).OverrideHideFromNonAdminCheck
+    End Function
+
+    Friend Shared Function GetOverrideHideOnClockListCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).OverrideHideOnClockListCheck
+    End Function
+
+    Friend Shared Function GetOverrideLimitHoursUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).OverrideLimitHoursUpDown
+    End Function
+
+    Friend Shared Function GetPanel9(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).Panel9
+    End Function
+
+    Friend Shared Function GetParallelPayrollCodeBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtParallelPayrollCode
+    End Function
+
+    Friend Shared Function GetPayLevelAutoAdjustCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).PayLevelAutoAdjustCombo
+    End Function
+
+    Friend Shared Function GetPayLevelAutoAdjustDatePanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).PayLevelAutoAdjustDatePanel
+    End Function
+
+    Friend Shared Function GetPayLevelAutoAdjustPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).PayLevelAutoAdjustPanel
+    End Function
+
+    Friend Shared Function GetPayLevelCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).PayLevelCombo
+    End Function
+
+    Friend Shared Function GetPayLevelLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).PayLevelLabel
+    End Function
+
+    Friend Shared Function GetPinCode(ByVal target As Object) As Object
+        Return DirectCast(target, OnBoardingStaffInfo).PinCode
+    End Function
+
+    Friend Shared Function GetPnlAvgWeeklyHrs(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).pnlAvgWeeklyHrs
+    End Function
+
+    Friend Shared Function GetPnlMobileApp(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).pnlMobileApp
+    End Function
+
+    Friend Shared Function GetPnlStaffInfo(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).pnlStaffInfo
+    End Function
+
+    Friend Shared Function GetPnlTabsLoc(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).pnlTABSLoc
+    End Function
+
+    Friend Shared Function GetQualificationCount2(ByVal target As Object) As Integer
+        Return DirectCast(target, APIDictionaryList(Of String, Qualification)).Count
+    End Function
+
+    Friend Shared Function GetQualificationsGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).QualificationsGrid
+    End Function
+
+    Friend Shared Function GetRatesGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).RatesGrid
+    End Function
+
+    Friend Shared Function GetRoleCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clGroups.clRole)).Count
+    End Function
+
+    Friend Shared Function GetServiceItemsCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).ServiceItemsCombo
+    End Function
+
+    Friend Shared Function GetShiftTemplateCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of ShiftTemplate)).Count
+    End Function
+
+    Friend Shared Function GetSiteInfoCount(ByVal target As Object) As Integer
+        Return DirectCast(target, APIDictionaryList(Of String, SiteInfo)).Count
+    End Function
+
+    Friend Shared Function GetStaffListItemCode(ByVal target As Object) As Object
+        Return DirectCast(target, StaffListItem).Code
+    End Function
+
+    Friend Shared Function GetStartTemplateFromPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).StartTemplateFromPicker
+    End Function
+
+    Friend Shared Function GetTabLocations(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).tabLocations
+    End Function
+
+    Friend Shared Function GetTabNotes(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).tabNotes
+    End Function
+
+    Friend Shared Function GetTabOnboarding(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).tabOnboarding
+    End Function
+
+    Friend Shared Function GetTabOverrides(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).tabOverrides
+    End Function
+
+    Friend Shared Function GetTabPages(ByVal target As Object) As Object
+        Return DirectCast(target, TabControl).TabPages
+    End Function
+
+    Friend Shared Function GetTabQualifications(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).tabQualifications
+    End Function
+
+    Friend Shared Function GetTemplateNameComboBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).TemplateNameCombo
+    End Function
+
+    Friend Shared Function GetTxtDisplayName(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtDisplayName
+    End Function
+
+    Friend Shared Function GetTxtEmail(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtEmail
+    End Function
+
+    Friend Shared Function GetTxtFirstName(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtFirstName
+    End Function
+
+    Friend Shared Function GetTxtMobile(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtMobile
+    End Function
+
+    Friend Shared Function GetTxtPayrollCode(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtPayrollCode
+    End Function
+
+    Friend Shared Function GetTxtSurname(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtSurname
+    End Function
+
+    Friend Shared Function GetTxtTabsLoc(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtTABSLoc
+    End Function
+
+    Friend Shared Function GetUniqueListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, APIUnorderedUniqueList(Of String)).Count
+    End Function
+
+    Friend Shared Function GetUpdHours(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).updHours
+    End Function
+
+    Friend Shared Function GetUpdHrsBefOT(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).updHrsBefOT
+    End Function
+
+    Friend Shared Function GetUpdLimitHours(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).updLimitHours
+    End Function
+
+    Friend Shared Function GetUpdMinHrs(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).updMinHrs
+    End Function
+
+    Friend Shared Function GetUpdOverrideMinHoursValue(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).updOverrideMinHoursValue
+    End Function
+
+    Friend Shared Function GetUseLogBookCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).UseLogBookCheck
+    End Function
+
+    Friend Shared Function GetUsePasswordCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).UsePasswordCheck
+    End Function
+
+    Friend Shared Function GetWdlHoursLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).WdlHoursLabel
+    End Function
+
+    Friend Shared Function GetWdlUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).WdlUpDown
+    End Function
+
+    Friend Shared Sub SetComboText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, ComboBox).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetContactAddress(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingConfig.OnBoardingContactInfo).ContactAddress = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetContactName(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingConfig.OnBoardingContactInfo).Contactname = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetContactPhoneNumber(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingConfig.OnBoardingContactInfo).ContactPhoneNumber = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetControlTag(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Control).Tag = DirectCast(value, Object)
+    End Sub
+
+    Friend Shared Sub SetDisplayName(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingStaffInfo).DisplayName = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetExternalPayrollCode(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingStaffInfo).ExternalPayrollCode = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetGridDataSource(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).DataSource = DirectCast(value, Object)
+    End Sub
+
+    Friend Shared Sub SetNonPayrollStaff(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, OnBoardingStaffInfo).NonPayrollStaff = value
+    End Sub
+
+    Friend Shared Sub SetPayGroup(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingStaffInfo).PayGroup = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetPinCode(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, OnBoardingStaffInfo).PinCode = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetStartPosition(ByVal target As Object, ByVal value As FormStartPosition)
+        DirectCast(target, Form).StartPosition = value
+    End Sub
+
+    Friend Shared Sub SetWelcomeEmailSent(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, OnBoardingStaffInfo).WelcomeEmailSent = value
+    End Sub
+
+    Friend Shared Function GetRowAddInfoCount(ByVal target As Object) As Integer
+        Return DirectCast(target, uctGrid.rowAddInfo).Count
+    End Function
+
+    Friend Shared Sub SetRowColAllowEditing(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, C1.Win.C1FlexGrid.RowCol).AllowEditing = value
+    End Sub
+
+    Friend Shared Sub SetCellBackColor(ByVal target As Object, ByVal value As Color)
+        Global.WelroDex.RetroRoster.SetCellBackColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetCellForeColor(ByVal target As Object, ByVal value As Color)
+        Global.WelroDex.RetroRoster.SetCellForeColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetRowVisible(ByVal target As Object, ByVal value As Boolean)
+        Global.WelroDex.frmImportAccruals.SetRowVisible(target, value)
+    End Sub
+
+    Friend Shared Function GetGridRows2(ByVal grid As Object) As Object
+        Return Global.WelroDex.clsGenericAccrImport.GetGridRows(grid)
+    End Function
+
+    Friend Shared Function GetColumnCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clGroups.clColumn)).Count
+    End Function
+
+    Friend Shared Sub SetGridSelectionMode(ByVal target As Object, ByVal value As C1.Win.C1FlexGrid.SelectionModeEnum)
+        DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).SelectionMode = value
+    End Sub
 End Class
 End Namespace

@@ -13,7 +13,7 @@ Public Class frmStaffSelectExport
     Private StaffOrig As Core.StaffList
     Private StaffToChange As Core.StaffList
     Private PayrollFormat As modEnums.enmPayrollFormat
-    Private Mappings As clGlobalSettings.clMYOB
+    Private Mappings As clGlobalSettings.MyobSettings
 
     ''' <summary>
     ''' Leaves the list empty; one of the Populate methods must be called before the form is shown.
@@ -24,7 +24,7 @@ Public Class frmStaffSelectExport
     ''' <summary>
     ''' Fills the list right away through PopulateForNonAPI.
     ''' </summary>
-    Public Sub New(PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.clMYOB, Staff As clStaff, StaffExt As clStaffExt, SiteCode As String)
+    Public Sub New(PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, Staff As clStaff, StaffExt As clStaffExt, SiteCode As String)
         InitializeComponent()
 
         PopulateForNonAPI(PayrollFormat, Mappings, Staff, StaffExt, SiteCode)
@@ -35,7 +35,7 @@ Public Class frmStaffSelectExport
     ''' AVAILABLE_FOR_ONBOARDING. Every export method reads StaffToChange and StaffOrig, which only
     ''' PopulateForAPI sets.
     ''' </summary>
-    Public Sub PopulateForNonAPI(PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.clMYOB, Staff As clStaff, StaffExt As clStaffExt, SiteCode As String)
+    Public Sub PopulateForNonAPI(PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, Staff As clStaff, StaffExt As clStaffExt, SiteCode As String)
         Dim MaxIndex As Integer
         Dim SiteIndex As Integer
         Dim i As Integer
@@ -87,7 +87,7 @@ Public Class frmStaffSelectExport
     ''' staff without a FlareId. StaffOrig and StaffToChange are both handed to the save after an
     ''' export.
     ''' </summary>
-    Public Sub PopulateForAPI(PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.clMYOB, StaffOrig As Core.StaffList, StaffToChange As Core.StaffList, SiteCode As String)
+    Public Sub PopulateForAPI(PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, StaffOrig As Core.StaffList, StaffToChange As Core.StaffList, SiteCode As String)
         Dim MaxIndex As Integer
         Dim i As Integer
         Dim LVI As ListViewItem

@@ -71,5 +71,8 @@ Partial Public Class frmStaffSelect_API
         End Try
     End Sub
 
+    Friend Shared Function GetListItemByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

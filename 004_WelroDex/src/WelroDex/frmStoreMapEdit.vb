@@ -5,6 +5,13 @@ Public Class frmStoreMapEdit
 
     Private mPayrollFormat As enmPayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO
 
+    ''' <summary>
+    ''' For the new-look form built on this one, which sets the fields itself.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Public Sub New(ByVal ParentForm As frmStoreMap, ByVal ForEdit As Boolean, ByVal PayrollFormat As enmPayrollFormat)
 
         ' This call is required by the designer.

@@ -58,7 +58,7 @@ Public Class frmStoreSelection
         Dim installCode As String
         Dim siteIndex As Integer
 
-        If RosterDates2.DateTimeProvider.DefaultSiteName <> Me.cboStore.SelectedItem Then
+        If App.RosterHelpers.DefaultSiteName <> Me.cboStore.SelectedItem Then
             server = _comodFiles.AppCredentials.Server
             username = _comodFiles.AppCredentials.Username
             installCode = _comodFiles.AppCredentials.InstallCode
@@ -73,12 +73,12 @@ Public Class frmStoreSelection
 
             If Me.cboStore.SelectedItem = _comodFiles.Access.MainSiteName Then
                 'Set Main Site Information
-                SiteDialogs.Instance2.setServerSettings(Nothing, server & "working", _
+                StartupHelpers.StartupTasks.ConnectToSite(Nothing, server & "working", _
                                 _comodFiles.Paths(server & "working", username), username, _
                                       installCode, False)
 
-                RosterDates2.DateTimeProvider.CurrentUsername = username
-                RosterDates2.DateTimeProvider.DefaultSiteName = _comodFiles.Access.MainSiteName
+                App.RosterHelpers.CurrentUsername = username
+                App.RosterHelpers.DefaultSiteName = _comodFiles.Access.MainSiteName
             Else
                 siteIndex = _comodFiles.Access.IndexOfSite(Me.cboStore.Text)
                 ' An unknown site name falls back to the first site, which requires Sites to hold
@@ -89,17 +89,17 @@ Public Class frmStoreSelection
                     mSite = _comodFiles.Access.Sites(0)
                 End If
 
-                SiteDialogs.Instance2.setServerSettings(Nothing, mSite.Server & "working", _
+                StartupHelpers.StartupTasks.ConnectToSite(Nothing, mSite.Server & "working", _
                         MyFilesPath(mSite), mSite.Username, mSite.InstallCode, True)
 
-                RosterDates2.DateTimeProvider.CurrentUsername = mSite.Username
-                RosterDates2.DateTimeProvider.DefaultSiteName = mSite.Name
+                App.RosterHelpers.CurrentUsername = mSite.Username
+                App.RosterHelpers.DefaultSiteName = mSite.Name
             End If
         Else
-            SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+            StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
 
-            RosterDates2.DateTimeProvider.CurrentUsername = Cloud.Session.modSession.OrigUsername
-            RosterDates2.DateTimeProvider.DefaultSiteName = _comodFiles.Access.MainSiteName
+            App.RosterHelpers.CurrentUsername = Cloud.Session.modSession.OrigUsername
+            App.RosterHelpers.DefaultSiteName = _comodFiles.Access.MainSiteName
         End If
 
         ' Departments are reloaded only outside a payroll bureau, and copied into the settings

@@ -85,5 +85,45 @@ Partial Public Class frmSurveySettings
     ''' </summary>
     Public ListOfSurveyQuestionControls As SortedList(Of Integer, ucSurveyQuestionEntry)
     Public Event GridLoaded As GridLoadedEventHandler
+
+    Friend Shared Function ParseDouble(ByVal text As Object) As Double
+        Return Global.CompilerShims.RosterHelpers.ParseDouble(text)
+    End Function
+
+    Friend Shared Function GetEndDate(ByVal target As Object) As Date
+        Return DirectCast(target, Surveys.Survey).EndDate
+    End Function
+
+    Friend Shared Function GetSendEmailCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSurveySettings).SendEmailCheck
+    End Function
+
+    Friend Shared Function GetShowAllQuestionsCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSurveySettings).ShowAllQuestionsCheck
+    End Function
+
+    Friend Shared Function GetSurveyName(ByVal target As Object) As Object
+        Return DirectCast(target, Surveys.Survey).Name
+    End Function
+
+    Friend Shared Function GetSurveyNameTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmSurveySettings).SurveyNameTextBox
+    End Function
+
+    Friend Shared Sub SetSurveyEndDate(ByVal target As Object, ByVal value As Date)
+        DirectCast(target, Surveys.Survey).EndDate = value
+    End Sub
+
+    Friend Shared Sub SetSurveyMandatory(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Surveys.Survey).Mandatory = value
+    End Sub
+
+    Friend Shared Sub SetSurveyName(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Surveys.Survey).Name = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetWhenToShow(ByVal target As Object, ByVal value As Surveys.Survey.eWhentoShow)
+        DirectCast(target, Surveys.Survey).WhenToShow = value
+    End Sub
 End Class
 End Namespace

@@ -62,5 +62,45 @@ Partial Public Class frmTSShiftPopup
     ''' window.
     ''' </summary>
     Private Shared ActiveInstance As frmTSShiftPopup
+
+    Friend Shared Function GetLocalizedString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub SetButtonHighlight(ByVal a As Object, ByVal value As Boolean)
+        Global.WelroDex.frmNewLookSettingsLeave.SetButtonHighlight(a, value)
+    End Sub
+
+    Friend Shared Sub SetButtonInvertBorder(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetButtonInvertBorder(target, value)
+    End Sub
+
+    Friend Shared Sub SetButtonStyle(ByVal target As Object, ByVal value As NewButton.NewButtonStyle)
+        Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetButtonStyle(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarControlBoxImageColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarControlBoxImageColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarHighlightColor(ByVal target As Object, ByVal value As Color)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarHighlightColor(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarIcon(ByVal target As Object, ByVal value As Object)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarIcon(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarIconVisible(ByVal target As Object, ByVal value As NewTitleBar.ICON_VISIBLE)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarIconVisible(target, value)
+    End Sub
+
+    Friend Shared Sub SetTitleBarText(ByVal target As Object, ByVal value As Object)
+        Global.App.RosterSelection.DayGroupForm.SetTitleBarText(target, value)
+    End Sub
+
+    Friend Shared Function GetStaffCode(ByVal target As Object) As Object
+        Return DirectCast(target, ObsaTo.Core.StaffListItem).OldStaffCode
+    End Function
 End Class
 End Namespace

@@ -53,5 +53,9 @@ Partial Public Class frmTimePicker
             MyBase.Dispose(disposing)
         End Try
     End Sub
+
+    Friend Shared Function GetBoxedInt(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

@@ -161,7 +161,7 @@ Partial Public Class frmViewTimesheet
             Exit Sub
         End If
 
-        If mbViewingAtCentral Then SiteDialogs.Instance2.ShowNoMainSite(Me, True, False)
+        If mbViewingAtCentral Then StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
 
         lsRate = "Browse Roster and Timesheets"
 

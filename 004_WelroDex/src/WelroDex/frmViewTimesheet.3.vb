@@ -7,7 +7,10 @@ Partial Public Class frmViewTimesheet
 
     Protected ClockTimesWeek1 As clClockTimes = New clClockTimes()
     Protected ClockTimesWeek2 As clClockTimes = New clClockTimes()
+    ' Repeats _selectedDates of frmViewTimesheet.2.vb (line 36), the copy that is built.
+#If False Then
     Private _selectedDates As List(Of Date) = New List(Of Date)
+#End If
     Protected WithEvents btnSendToTester As Button
 
     Public Sub New(ByVal stfUse As clStaff, ByVal subUse As clSubmitted,
@@ -33,7 +36,7 @@ Partial Public Class frmViewTimesheet
         If msubUse.PayGroups.Groups.Count > 0 Then
             mpayUse = msubUse.PayGroups
         Else
-            mpayUse = Groups.FindPayGroupActive(mtStartDate)
+            mpayUse = Groups.GetPayGroupAt(mtStartDate)
         End If
         miRowIndex = msubUse.Rows.IndexOf(msStaffCode)
         ReadLocOpts(Me, "", "")

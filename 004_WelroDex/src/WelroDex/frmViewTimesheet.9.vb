@@ -19,7 +19,7 @@ Partial Public Class frmViewTimesheet
     End If
 
     If mbViewingAtCentral Then
-      SiteDialogs.Instance2.ShowNoMainSite(Me, False, False)
+      StartupHelpers.StartupTasks.ShowNoMainSite(Me, False, False)
     End If
 
     ' The GarviDex settings held in _garviDexSettings are put back into _comodFiles on every close,

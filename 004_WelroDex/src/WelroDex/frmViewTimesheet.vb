@@ -83,5 +83,60 @@ Partial Public Class frmViewTimesheet
     ''' </summary>
     Friend Shared Instance As frmViewTimesheet
 
+    Friend Shared Function BoxInt(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function ConvertDepartmentsForPrinting(ByVal settings As Object) As Object
+        Return Global.App.RosterHelpers.ConvertDepartmentsForPrinting(settings)
+    End Function
+
+    Friend Shared Sub InitialiseSubmittedColumns(ByVal submitted As Object, ByVal group As Object)
+        Global.RosterPrinting2.RosterPrintHelper.InitialiseSubmittedColumns(submitted, group)
+    End Sub
+
+    Friend Shared Function GetAwardCompareButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).btnAwardCompare
+    End Function
+
+    Friend Shared Function GetDetailPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).pnlDetail
+    End Function
+
+    Friend Shared Function GetPayPeriodOption(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).optPayPeriod
+    End Function
+
+    Friend Shared Function GetPrintButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).btnPrint
+    End Function
+
+    Friend Shared Function GetPrintTimesheetButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).btnPrintTimesheet
+    End Function
+
+    Friend Shared Function GetStep0Panel(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).pnlStep0
+    End Function
+
+    Friend Shared Function GetStep1Panel(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).pnlStep1
+    End Function
+
+    Friend Shared Function GetStep2Panel(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).pnlStep2
+    End Function
+
+    Friend Shared Function GetStep3Panel(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).pnlStep3
+    End Function
+
+    Friend Shared Function GetWeek2Tab(ByVal target As Object) As Object
+        Return DirectCast(target, frmViewTimesheet).tabWeek2
+    End Function
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
 End Class
 End Namespace

@@ -83,12 +83,12 @@ Partial Public Class hrstatistics
                         tStaff = Nothing
                         vFile = CompilerShims.RosterHelpers.GetSiteFiles(Me, sSite, BHO, vAccess)
 
-                        tStaff = vFile.Pull_StaffList.ConvertToPrintStaff()
+                        tStaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(vFile.Site_Stafflist())
 
                         ' An error here drops only the rest of this site's staff; later sites are
                         ' still read.
                         Try
-                            Staff = vFile.AdjustForDummySites(vFile.Pull_StaffList)
+                            Staff = vFile.AdjustForDummysites_FromCentralised(vFile.Site_Stafflist())
 
                             itemIndex = -1
                             For Each vItem In tStaff

@@ -106,7 +106,7 @@ Partial Public Module modAlert
 
         ' The list is reset before this exit, so non-standard rosters return no alerts rather than
         ' stale ones.
-        If m_RosterType <> enumRosterType.Standard Then Exit Sub
+        If m_RosterType <> enumRosterType.NORMAL_ROSTER Then Exit Sub
 
         ' Checks 7 days for a weekly roster or 14 for a fortnightly one.
         If _comodFiles.GarviDex.FortnightlyRoster = False Then

@@ -255,7 +255,7 @@ jmp:		Return StaffFullName
 			AlertDetails = New List(Of modAlert.clsAlertDetail)
 
 			' Only standard rosters are checked. Any other type returns an empty list.
-			If RosterType <> modEnums.enumRosterType.Standard Then Exit Sub
+			If RosterType <> modEnums.enumRosterType.NORMAL_ROSTER Then Exit Sub
 
 			' Day runs 0 to 13 for a fortnight and 0 to 6 for a week, and is added to
 			' RosterStartDate for each date.

@@ -17,7 +17,7 @@ Partial Public Module modConvertToPrintableData
 
         Dim Section As clPrintData.SectionDetail
         Dim Heading As clPrintData.HeadingRowDetail
-        Dim PayGroup As clGroups.clPayGroup = Groups.GroupForDate(StartDate)
+        Dim PayGroup As clGroups.clPayGroup = Groups.GetPayGroupAt(StartDate)
         Dim StaffName As String = stfUse.FullNameFromCode(subUse.Rows(RowIndex).StaffCode, True, False, False, True)
         Dim MaxColumns As Integer
         Dim C As Integer

@@ -1,12 +1,12 @@
 Namespace WelroDex
 Partial Public Module modConvertToPrintableData
 
-    Private Function GetRosterDayFooter(ByVal ESplit As modEnums.enmSplitEnds, ByVal Footer As String, ByVal Caption As Boolean) As String
+    Private Function LastSplitEndText(ByVal ESplit As modEnums.enmSplitEnds, ByVal Footer As String, ByVal Caption As Boolean) As String
 
         Select Case ESplit
 
             Case modEnums.enmSplitEnds.FIRST_PATIENT
-                GetRosterDayFooter = Footer
+                LastSplitEndText = Footer
             Case modEnums.enmSplitEnds.FIRST_PATIENT_UNTIL_CLOSE
                 ' Jumps into the UNTIL_CLOSE branch, so this end gets the close caption only when
                 ' Caption is True and otherwise keeps Footer.
@@ -18,46 +18,46 @@ Partial Public Module modConvertToPrintableData
                 GoTo SplitUntilRequired
 
             Case modEnums.enmSplitEnds.FROM_OPEN
-                GetRosterDayFooter = Footer
+                LastSplitEndText = Footer
 
             Case modEnums.enmSplitEnds.UNTIL_CLOSE, modEnums.enmSplitEnds.FROM_OPEN_UNTIL_CLOSE
 SplitUntilClose:
                 If Caption Then
-                    GetRosterDayFooter = My.Resources.MiscStrings.MISC_ROSTER_DAY_FOOTER_CAPTION_CLOSE
+                    LastSplitEndText = My.Resources.MiscStrings.MISC_ROSTER_DAY_FOOTER_CAPTION_CLOSE
                 Else
-                    GetRosterDayFooter = Footer
+                    LastSplitEndText = Footer
                 End If
 
             Case modEnums.enmSplitEnds.UNTIL_REQUIRED, modEnums.enmSplitEnds.FROM_OPEN_UNTIL_REQUIRED
 SplitUntilRequired:
-                GetRosterDayFooter = My.Resources.MiscStrings.MISC_ROSTER_DAY_FOOTER_CAPTION_REQ_STAFF
+                LastSplitEndText = My.Resources.MiscStrings.MISC_ROSTER_DAY_FOOTER_CAPTION_REQ_STAFF
 
             Case Else
-                GetRosterDayFooter = Footer
+                LastSplitEndText = Footer
 
         End Select
 
     End Function
 
 
-    Private Function GetRosterDayHeader(ByVal ESplit As modEnums.enmSplitEnds, Header As String) As String
+    Private Function FirstSplitStartText(ByVal ESplit As modEnums.enmSplitEnds, Header As String) As String
 
         Select Case ESplit
 
             ' Splits starting at open get the header caption resource named CLOSE; first-patient
             ' starts get the required-staff caption.
             Case modEnums.enmSplitEnds.FROM_OPEN, modEnums.enmSplitEnds.FROM_OPEN_UNTIL_CLOSE, modEnums.enmSplitEnds.FROM_OPEN_UNTIL_REQUIRED
-                GetRosterDayHeader = My.Resources.MiscStrings.MISC_ROSTER_DAY_HEADER_CAPTION_CLOSE
+                FirstSplitStartText = My.Resources.MiscStrings.MISC_ROSTER_DAY_HEADER_CAPTION_CLOSE
             Case modEnums.enmSplitEnds.FIRST_PATIENT, modEnums.enmSplitEnds.FIRST_PATIENT_UNTIL_CLOSE, modEnums.enmSplitEnds.FIRST_PATIENT_UNTIL_REQUIRED
-                GetRosterDayHeader = My.Resources.MiscStrings.MISC_ROSTER_DAY_HEADER_CAPTION_REQ_STAFF
+                FirstSplitStartText = My.Resources.MiscStrings.MISC_ROSTER_DAY_HEADER_CAPTION_REQ_STAFF
 
             Case Else
-                GetRosterDayHeader = Header
+                FirstSplitStartText = Header
         End Select
 
     End Function
 
-    Private Sub GetRosterSplitColours(ByVal Allowance As String, ByRef FCol As Color, ByRef BCol As Color, ByVal EPayGroup As clGroups.clPayGroup, _
+    Private Sub SetColoursForDepartmentAndRole(ByVal Allowance As String, ByRef FCol As Color, ByRef BCol As Color, ByVal EPayGroup As clGroups.clPayGroup, _
                                       ByVal PayGroup As String)
 
         Dim R As Integer

@@ -241,7 +241,7 @@ Partial Public Module modConvertToPrintableData
             If useRoster.ContainsDailyNotes(Departments, GlobalSettings.Roster.SepNotesByDept AndAlso GarviDex.Departments.Count > 0) Then
                 daysHead = New clPrintData.HeadingRowDetail(If(GlobalSettings.Roster.ExtendNotes, 140, 60), modPrint.enumTextAlignment.MiddleCentre, 8, Drawing.FontStyle.Bold, True)
                 ' A blank first cell sits over the name column.
-                daysHead.Cells.AddText("", modPrint.enumTextAlignment.FrameworkDefault, clPrintData.enumBorders.NONE, clPrintData.enumBorders.NONE, False, Nothing)    ' Notes column skipped
+                daysHead.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.NONE, False, Nothing)    ' Notes column skipped
                 For iDay = 0 To 6
                     If Not OnlyDaysWithShifts OrElse AnyRowHasSplitsOnDay(PrintStaffRows.Rows, iDay) Then
                         ' notes for this day
@@ -263,14 +263,14 @@ Partial Public Module modConvertToPrintableData
         ' The first heading row holds day names across each day's three columns. The second row
         ' holds the column labels.
         daysHead = New clPrintData.HeadingRowDetail(15, modPrint.enumTextAlignment.MiddleCentre, 12, Drawing.FontStyle.Bold, False)
-        daysHead.Cells.AddText("", modPrint.enumTextAlignment.FrameworkDefault, clPrintData.enumBorders.NONE, clPrintData.enumBorders.RIGHT Or clPrintData.enumBorders.BOTTOM, False, Nothing)    ' name column
+        daysHead.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.RIGHT Or clPrintData.enumBorders.BOTTOM, False, Nothing)    ' name column
         daysHead2 = New clPrintData.HeadingRowDetail(15, modPrint.enumTextAlignment.MiddleCentre, 12, Drawing.FontStyle.Bold, False)
-        daysHead2.Cells.AddText("Staff Name", modPrint.enumTextAlignment.MiddleLeft, modPrint.enumTextAlignment.FrameworkDefault, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM, False, Nothing)    ' name column
+        daysHead2.Cells.AddText("Staff Name", modPrint.enumTextAlignment.MiddleLeft, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM, False, Nothing)    ' name column
 
         For iDay As Integer = 0 To 6
             If Not OnlyDaysWithShifts OrElse AnyRowHasSplitsOnDay(PrintStaffRows.Rows, iDay) Then
 
-                daysHead.Cells.AddText("", modPrint.enumTextAlignment.FrameworkDefault, clPrintData.enumBorders.NONE, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.TOP Or clPrintData.enumBorders.BOTTOM, False, Nothing)
+                daysHead.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.TOP Or clPrintData.enumBorders.BOTTOM, False, Nothing)
 
                 ' Rotating and template rosters show only weekday names, since they are not tied
                 ' to a calendar week. The escaped slashes print a literal "/" whatever the
@@ -281,14 +281,14 @@ Partial Public Module modConvertToPrintableData
 
                 daysHead.Cells.AddText("", modPrint.enumTextAlignment.MiddleLeft, clPrintData.enumBorders.NONE, clPrintData.enumBorders.RIGHT Or clPrintData.enumBorders.TOP Or clPrintData.enumBorders.BOTTOM, False, Nothing)    ' Separator column
 
-                daysHead2.Cells.AddText("On Duty", modPrint.enumTextAlignment.FrameworkDefault, clPrintData.enumBorders.NONE, clPrintData.enumBorders.ALL, False, Nothing)    ' Start Time column
-                daysHead2.Cells.AddText("Breaks", modPrint.enumTextAlignment.FrameworkDefault, clPrintData.enumBorders.NONE, clPrintData.enumBorders.ALL, False, Nothing)    ' Break column
-                daysHead2.Cells.AddText("Off Duty", modPrint.enumTextAlignment.FrameworkDefault, clPrintData.enumBorders.NONE, clPrintData.enumBorders.ALL, False, Nothing)    ' Finish Time column
+                daysHead2.Cells.AddText("On Duty", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.ALL, False, Nothing)    ' Start Time column
+                daysHead2.Cells.AddText("Breaks", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.ALL, False, Nothing)    ' Break column
+                daysHead2.Cells.AddText("Off Duty", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.ALL, False, Nothing)    ' Finish Time column
             End If
         Next
 
         If LocOpts.Roster.PrintTotalHours Then
-            daysHead2.Cells.AddText("Total\nHours", modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, False, Nothing)
+            daysHead2.Cells.AddText("Total\nHours", modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, False, Nothing)
         End If
 
         newSection.HeadingRows.Add(daysHead)
@@ -439,15 +439,15 @@ Partial Public Module modConvertToPrintableData
             ' The totals row uses the same per-day condition and three cells per day as the staff
             ' rows.
             Dim RowwOfTotals As clPrintData.RowDetail = New clPrintData.RowDetail(45, modPrint.enumTextAlignment.MiddleCentre, 12, Drawing.FontStyle.Regular)
-            RowwOfTotals.Cells.AddText("TOTAL STAFF REQUIRED TO FILL SHIFTS", modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, False, Nothing)
+            RowwOfTotals.Cells.AddText("TOTAL STAFF REQUIRED TO FILL SHIFTS", modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, False, Nothing)
 
             For iDay As Integer = 0 To 6
                 If Not OnlyDaysWithShifts OrElse AnyRowHasSplitsOnDay(PrintStaffRows.Rows, iDay) Then
-                    RowwOfTotals.Cells.AddText("", modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, False, Nothing)    ' start time column
+                    RowwOfTotals.Cells.AddText("", modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, False, Nothing)    ' start time column
                     ' The staff count sits in the middle, break, column of each day. The cells on
                     ' either side are blank.
-                    RowwOfTotals.Cells.AddText(useRoster.StaffCountOnDay(Departments, iDay, GetRolesCountedInWorkedHours(payUse, False, True), deptList), modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, False, Nothing)    ' break column
-                    RowwOfTotals.Cells.AddText("", modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, modPrint.enumTextAlignment.FrameworkDefault, False, Nothing)    ' Finish Time column
+                    RowwOfTotals.Cells.AddText(useRoster.StaffCountOnDay(Departments, iDay, GetRolesCountedInWorkedHours(payUse, False, True), deptList), modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, False, Nothing)    ' break column
+                    RowwOfTotals.Cells.AddText("", modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, modPrint.enumTextAlignment.NotSet, False, Nothing)    ' Finish Time column
                 End If
             Next
 

@@ -13,10 +13,10 @@ Partial Public Module modConvertToPrintableData
     Dim section As New clPrintData.SectionDetail(sectionTitle, 10, 28, 100, False)
 
     Dim headingRow As New clPrintData.HeadingRowDetail(40, enumTextAlignment.MiddleCentre, 14, Drawing.FontStyle.Bold, False)
-    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(25432), enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
-    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(245464), enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
-    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(245524), enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
-    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(245544), enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(25432), enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
+    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(245464), enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
+    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(245524), enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
+    headingRow.Cells.AddText(StringTable.StringTable.GetMessageText(245544), enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
     section.HeadingRows.Add(headingRow)
 
     For i As Integer = 0 To wageRates.Count - 1
@@ -26,20 +26,20 @@ Partial Public Module modConvertToPrintableData
         Dim row As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, Drawing.FontStyle.Regular)
         Dim staffIndex As Integer = staffList.IndexOf(wageRates.Item(i).StaffCode, True)
         If staffIndex = -1 Then
-          row.Cells.AddText(StringTable.StringTable.GetMessageText(16318) & wageRates.Item(i).StaffCode, enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+          row.Cells.AddText(StringTable.StringTable.GetMessageText(16318) & wageRates.Item(i).StaffCode, enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
           ' Fills the first-name cell so every row keeps four cells and the rate and email stay
           ' under their headings.
-          row.Cells.AddText("", enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+          row.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
         Else
           ' Need to get the name of the employee so we know who the changes are for.
           If staffList(staffIndex).WasTerminatedBefore(asAtDate) Then
             ' Employees terminated before asAtDate get the same prefix text as an unmatched staff
             ' code.
-            row.Cells.AddText(StringTable.StringTable.GetMessageText(16318) & staffList(staffIndex).Surname, enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+            row.Cells.AddText(StringTable.StringTable.GetMessageText(16318) & staffList(staffIndex).Surname, enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
           Else
-            row.Cells.AddText(staffList(staffIndex).Surname, enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+            row.Cells.AddText(staffList(staffIndex).Surname, enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
           End If
-          row.Cells.AddText(staffList(staffIndex).FirstName, enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+          row.Cells.AddText(staffList(staffIndex).FirstName, enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
         End If
 
         If wageRate.ChangedSinceLastTS = True Then
@@ -49,19 +49,19 @@ Partial Public Module modConvertToPrintableData
           If showRates = True _
           AndAlso (_comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) _
           OrElse (staffIndex <> -1 AndAlso Not RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(staffList(staffIndex)))) Then
-            row.Cells.AddText(Format(wageRate.BaseHourlyRate, StringTable.StringTable.GetMessageText(4932)), enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+            row.Cells.AddText(Format(wageRate.BaseHourlyRate, StringTable.StringTable.GetMessageText(4932)), enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
           Else
-            row.Cells.AddText(StringTable.StringTable.GetMessageText(245566), enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+            row.Cells.AddText(StringTable.StringTable.GetMessageText(245566), enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
           End If
         Else
           ' Blank cell keeps the email in the fourth column when only the email changed.
-          row.Cells.AddText("", enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+          row.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
         End If
         If wageRate.EmailChangedSinceLastTS = True Then
-          row.Cells.AddText(wageRate.Email, enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+          row.Cells.AddText(wageRate.Email, enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
         Else
           ' Blank cell keeps four cells per row when only the rate changed.
-          row.Cells.AddText("", enumTextAlignment.Invalid, enumBorders.Invalid, enumBorders.Invalid, False, Nothing)
+          row.Cells.AddText("", enumTextAlignment.NotSet, enumBorders.NotSet, enumBorders.NotSet, False, Nothing)
         End If
 
         section.Rows.Add(row)
@@ -71,10 +71,10 @@ Partial Public Module modConvertToPrintableData
     ' With no changed entries, the section is returned with only its heading row and no column
     ' styles.
     If section.Rows.Count > 0 Then
-      section.ApplyColumnStyle(0, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Bold, enumBorders.Invalid)
-      section.ApplyColumnStyle(1, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Bold, enumBorders.Invalid)
-      section.ApplyColumnStyle(2, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Regular, enumBorders.Invalid)
-      section.ApplyColumnStyle(3, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Regular, enumBorders.Invalid)
+      section.ApplyColumnStyle(0, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Bold, enumBorders.NotSet)
+      section.ApplyColumnStyle(1, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Bold, enumBorders.NotSet)
+      section.ApplyColumnStyle(2, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Regular, enumBorders.NotSet)
+      section.ApplyColumnStyle(3, enumTextAlignment.MiddleLeft, 12, Drawing.FontStyle.Regular, enumBorders.NotSet)
     End If
 
     Return section

@@ -183,7 +183,7 @@ Partial Public Module modConvertToPrintableData
 
                     ' The blank first cell sits over the staff name column, so the notes line up
                     ' with the day columns.
-                    HeadingRow.Cells.AddText("", modPrint.enumTextAlignment.None, clPrintData.enumBorders.NONE, clPrintData.enumBorders.NONE, False, Nothing) 'makes room for a big empty cell
+                    HeadingRow.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.NONE, False, Nothing) 'makes room for a big empty cell
 
                     For i As Integer = 0 To 6
                         ' Every per-day loop in this method must use this same visibility test.
@@ -218,22 +218,22 @@ Partial Public Module modConvertToPrintableData
 
         ' Days of the week are added to the heading here
         ' Make the 1st cell blank for the StaffCodeName Name (Wide) Column
-        HeadingRow.Cells.AddText("", modPrint.enumTextAlignment.None, clPrintData.enumBorders.NONE, clPrintData.enumBorders.BOTTOM, False, Nothing)
+        HeadingRow.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.BOTTOM, False, Nothing)
 
         sub_header = New clPrintData.HeadingRowDetail(15, 'height
                                                       modPrint.enumTextAlignment.MiddleCentre, 'text alignment
                                                       12, 'font size
                                                       FontStyle.Bold, False) 'font style
 
-        sub_header.Cells.AddText("Staff Code", modPrint.enumTextAlignment.MiddleLeft, clPrintData.enumBorders.AllSides, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM, False, Nothing)
+        sub_header.Cells.AddText("Staff Code", modPrint.enumTextAlignment.MiddleLeft, clPrintData.enumBorders.ALL, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM, False, Nothing)
 
         Dim IsHoliday(6) As Boolean
         For i As Integer = 0 To 6
             If Not bHideEmptyDays OrElse AnyRowHasSplitsOnDay(roster2.Rows, i) Then
                 HeadingRow.Cells.AddText(
                     GetWeekdayNameFromIndex(i, GarviDex.StartingWeekDayIndex, False),
-                    modPrint.enumTextAlignment.None,
-                    clPrintData.enumBorders.AllSides,
+                    modPrint.enumTextAlignment.NotSet,
+                    clPrintData.enumBorders.ALL,
                     clPrintData.enumBorders.ALL,
                     False,
                     Nothing
@@ -244,8 +244,8 @@ Partial Public Module modConvertToPrintableData
                     If bMarkShiftSplitPoint Then
                         sub_header.Cells.AddText(
                             "",
-                            modPrint.enumTextAlignment.None,
-                            clPrintData.enumBorders.AllSides,
+                            modPrint.enumTextAlignment.NotSet,
+                            clPrintData.enumBorders.ALL,
                             clPrintData.enumBorders.ALL,
                             False,
                             Nothing
@@ -254,8 +254,8 @@ Partial Public Module modConvertToPrintableData
                 Else
                     sub_header.Cells.AddText(
                         Format(dateWeekStart.AddDays(i), "d MMMM"),
-                        modPrint.enumTextAlignment.None,
-                        clPrintData.enumBorders.AllSides,
+                        modPrint.enumTextAlignment.NotSet,
+                        clPrintData.enumBorders.ALL,
                         clPrintData.enumBorders.ALL,
                         False,
                         Nothing
@@ -282,9 +282,9 @@ Partial Public Module modConvertToPrintableData
         ' index 6.
         If LocOpts.Roster.PrintTotalHours Then
             sub_header.Cells.AddText("Total Hours",
-                                     modPrint.enumTextAlignment.None,
-                                     clPrintData.enumBorders.AllSides,
-                                     clPrintData.enumBorders.AllSides,
+                                     modPrint.enumTextAlignment.NotSet,
+                                     clPrintData.enumBorders.ALL,
+                                     clPrintData.enumBorders.ALL,
                                      False,
                                      Nothing)
         End If
@@ -402,7 +402,7 @@ Partial Public Module modConvertToPrintableData
 
         If bPrintStaffRoleOnly = True Then
             Dim DeptSummary As New clPrintData.RowDetail(45, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-            DeptSummary.Cells.AddText("Total Staff on Duty", modPrint.enumTextAlignment.None, clPrintData.enumBorders.AllSides, clPrintData.enumBorders.AllSides, False, Nothing)
+            DeptSummary.Cells.AddText("Total Staff on Duty", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.ALL, clPrintData.enumBorders.ALL, False, Nothing)
 
             'and populate each cell in the row accordingly
             For i As Integer = 0 To 6
@@ -410,9 +410,9 @@ Partial Public Module modConvertToPrintableData
                     If Not bHideEmptyDays OrElse AnyRowHasSplitsOnDay(roster2.Rows, i) Then
                         ' One count per visible day, so each figure sits under its day column.
                         DeptSummary.Cells.AddText(Roster.StaffCountOnDay(colArray, i, GetRolesCountedInWorkedHours(PayGroup, False, True), colArray),
-                                                  modPrint.enumTextAlignment.None,
-                                                  clPrintData.enumBorders.AllSides,
-                                                  clPrintData.enumBorders.AllSides,
+                                                  modPrint.enumTextAlignment.NotSet,
+                                                  clPrintData.enumBorders.ALL,
+                                                  clPrintData.enumBorders.ALL,
                                                   False,
                                                   Nothing
                                                   )
@@ -422,7 +422,7 @@ Partial Public Module modConvertToPrintableData
             Section.Rows.Add(DeptSummary) 'Add Summary To RTF
         End If
 
-        Section.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 14, FontStyle.Bold, clPrintData.enumBorders.AllSides)
+        Section.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 14, FontStyle.Bold, clPrintData.enumBorders.ALL)
 
         ' The middle columns stop one before the last index. The last column gets its
         ' right-aligned style only when total hours are printed.

@@ -177,7 +177,7 @@ Partial Public Module modConvertToPrintableData
             Dim lRow As New clPrintData.HeadingRowDetail(If(_comodFiles.GlobalSettings.Roster.ExtendNotes, 140, 60), modPrint.enumTextAlignment.MiddleCentre, 8, FontStyle.Bold, True)
             ' The blank first cell sits over the staff name column so the notes align with the
             ' days.
-            lRow.Cells.AddText("", modPrint.enumTextAlignment.Default, clPrintData.enumBorders.NONE, clPrintData.enumBorders.NONE, False, Nothing)
+            lRow.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.NONE, False, Nothing)
             For lCount As Integer = 0 To 6
                ' Every per-day loop must apply this same filter, or the note, heading, shift and
                ' count cells shift out of line with the day columns.
@@ -195,21 +195,21 @@ Partial Public Module modConvertToPrintableData
          End If
       End If
       Dim lHr As New clPrintData.HeadingRowDetail(15, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Bold, False)
-      lHr.Cells.AddText("", modPrint.enumTextAlignment.Default, clPrintData.enumBorders.NONE, clPrintData.enumBorders.BOTTOM, False, Nothing)
+      lHr.Cells.AddText("", modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NONE, clPrintData.enumBorders.BOTTOM, False, Nothing)
       Dim lHr1 As New clPrintData.HeadingRowDetail(15, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Bold, False)
-      lHr1.Cells.AddText(StringTable.StringTable.GetMessageText(29224), modPrint.enumTextAlignment.MiddleLeft, clPrintData.enumBorders.Default, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM, False, Nothing)
+      lHr1.Cells.AddText(StringTable.StringTable.GetMessageText(29224), modPrint.enumTextAlignment.MiddleLeft, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM, False, Nothing)
       For lCount As Integer = 0 To 6
          If lOnlyPrintWorkedDays = False OrElse AnyRowHasSplitsOnDay(lHoursRoster.Rows, lCount) Then
             If lOnlyPrintWorkedDays = False OrElse AnyRowHasSplitsOnDay(lHoursRoster.Rows, lCount) Then
-               lHr.Cells.AddText(_comodMain.GetWeekdayNameFromIndex(lCount, _comodFiles.GarviDex.StartingWeekDayIndex, False), modPrint.enumTextAlignment.Default, clPrintData.enumBorders.Default, clPrintData.enumBorders.ALL, False, Nothing)
+               lHr.Cells.AddText(_comodMain.GetWeekdayNameFromIndex(lCount, _comodFiles.GarviDex.StartingWeekDayIndex, False), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.ALL, False, Nothing)
                ' In wage or worked-hours mode the second heading row gets a cell only when shift
                ' duration is suppressed. Otherwise it carries the date.
                If pPrintWageInCost = True OrElse pPrintWorkedHoursOnly = True Then
                   If pSuppressShiftDurationIfNoAdvance = True Then
-                     lHr1.Cells.AddText(StringTable.StringTable.GetMessageText(80294), modPrint.enumTextAlignment.Default, clPrintData.enumBorders.Default, clPrintData.enumBorders.ALL, False, Nothing)
+                     lHr1.Cells.AddText(StringTable.StringTable.GetMessageText(80294), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.ALL, False, Nothing)
                   End If
                Else
-                  lHr1.Cells.AddText(Format(pStartDate.AddDays(lCount), StringTable.StringTable.GetMessageText(22826)), modPrint.enumTextAlignment.Default, clPrintData.enumBorders.Default, clPrintData.enumBorders.ALL, False, Nothing)
+                  lHr1.Cells.AddText(Format(pStartDate.AddDays(lCount), StringTable.StringTable.GetMessageText(22826)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.ALL, False, Nothing)
                End If
             End If
          End If
@@ -217,7 +217,7 @@ Partial Public Module modConvertToPrintableData
       ' The total hours heading exists only on the second heading row, and the count row below
       ' adds no cell for it.
       If _comodFiles.LocOpts.Roster.PrintTotalHours = True Then
-         lHr1.Cells.AddText(StringTable.StringTable.GetMessageText(247246), modPrint.enumTextAlignment.Default, clPrintData.enumBorders.Default, clPrintData.enumBorders.Default, False, Nothing)
+         lHr1.Cells.AddText(StringTable.StringTable.GetMessageText(247246), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
       End If
       lSection.HeadingRows.Add(lHr)
       lSection.HeadingRows.Add(lHr1)
@@ -308,17 +308,17 @@ Partial Public Module modConvertToPrintableData
       ' The staff count row is added only when pSuppressTotalHoursWorked is True.
       If pSuppressTotalHoursWorked = True Then
          Dim lTotal As New clPrintData.RowDetail(45, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-         lTotal.Cells.AddText(StringTable.StringTable.GetMessageText(217838), modPrint.enumTextAlignment.Default, clPrintData.enumBorders.Default, clPrintData.enumBorders.Default, False, Nothing)
+         lTotal.Cells.AddText(StringTable.StringTable.GetMessageText(217838), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
          For lCount As Integer = 0 To 6
             If lOnlyPrintWorkedDays = False OrElse AnyRowHasSplitsOnDay(lHoursRoster.Rows, lCount) Then
                ' The count includes only roles counted in worked hours, filtered by both
                ' department lists.
-               lTotal.Cells.AddText(CStr(pRoster.StaffCountOnDay(pDepartments, lCount, _comodMain.GetRolesCountedInWorkedHours(pGroup, False, True), pDeptNames)), modPrint.enumTextAlignment.Default, clPrintData.enumBorders.Default, clPrintData.enumBorders.Default, False, Nothing)
+               lTotal.Cells.AddText(CStr(pRoster.StaffCountOnDay(pDepartments, lCount, _comodMain.GetRolesCountedInWorkedHours(pGroup, False, True), pDeptNames)), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
             End If
          Next
          lSection.Rows.Add(lTotal)
       End If
-      lSection.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 14, FontStyle.Bold, clPrintData.enumBorders.Default)
+      lSection.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 14, FontStyle.Bold, clPrintData.enumBorders.NotSet)
       ' Middle columns are centred with a left border. The loop stops two short of
       ' lSection(False), leaving the last index for the total hours column.
       For lcount As Integer = 1 To lSection(False) - 2

@@ -20,7 +20,7 @@ Partial Public Module modConvertToPrintableData
 
         ' The pay group is looked up by the period start date, so every section built below shares
         ' one group.
-        ThisGroup = _comodFiles.Groups.Find(StartDate)
+        ThisGroup = _comodFiles.Groups.GetPayGroupAt(StartDate)
 
         If SingleStaffMember <> "" Then
 
@@ -99,21 +99,21 @@ Partial Public Module modConvertToPrintableData
         End If
 
         rowHead = New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 14, FontStyle.Bold, False)
-        rowHead.Cells.AddText("Days:", enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+        rowHead.Cells.AddText("Days:", enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
 
         ' The heading cells are "Days:", then one cell per day, then the total label. Columns 0, 1
         ' to 7 or 1 to 14, and 8 or 15 are styled to match this layout at the end.
         For CountHead = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
 
             If Not _comodFiles.GarviDex.FortnightlyRoster Then
-                rowHead.Cells.AddText(Format(StartDate.AddDays(CountHead), "ddd dd/MM"), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rowHead.Cells.AddText(Format(StartDate.AddDays(CountHead), "ddd dd/MM"), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             Else
-                rowHead.Cells.AddText(Format(StartDate.AddDays(CountHead), LookupString(246070)), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rowHead.Cells.AddText(Format(StartDate.AddDays(CountHead), LookupString(246070)), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             End If
 
         Next
 
-        rowHead.Cells.AddText(LookupString(181262), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+        rowHead.Cells.AddText(LookupString(181262), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
         secThis.HeadingRows.Add(rowHead)
 
         ' Sized to 14 days so one array fits both modes. It accumulates across all staff rows and
@@ -145,21 +145,21 @@ Partial Public Module modConvertToPrintableData
                 If TotWage <> 0 Then
 
                     rowDay = New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-                    rowDay.Cells.AddText(_comodMain.StaffName(stfUse, True, ShowSurnameLast, shftThis.Rows.Item(CountEve).StaffCode, False, False, "", False), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                    rowDay.Cells.AddText(_comodMain.StaffName(stfUse, True, ShowSurnameLast, shftThis.Rows.Item(CountEve).StaffCode, False, False, "", False), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
 
                     For CountCell = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
 
                         ' Zero days print as an empty cell rather than being left out, so every
                         ' row keeps the same number of columns as the heading.
                         If PayMinutes(CountCell) <> 0 Then
-                            rowDay.Cells.AddText(Format(PayMinutes(CountCell), "#,##0.00"), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                            rowDay.Cells.AddText(Format(PayMinutes(CountCell), "#,##0.00"), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
                         Else
-                            rowDay.Cells.AddText("", enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                            rowDay.Cells.AddText("", enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
                         End If
 
                     Next
 
-                    rowDay.Cells.AddText(Format(TotWage, "#,##0.00"), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                    rowDay.Cells.AddText(Format(TotWage, "#,##0.00"), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
 
                     secThis.Rows.Add(rowDay)
 
@@ -170,7 +170,7 @@ Partial Public Module modConvertToPrintableData
         Next
 
         rowTotal = New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-        rowTotal.Cells.AddText("Totals:", enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+        rowTotal.Cells.AddText("Totals:", enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
 
         GrandTotal = 0
 
@@ -178,9 +178,9 @@ Partial Public Module modConvertToPrintableData
 
             'Only insert a cell if there was an entereed value
             If TotalDay(CountTotal) <> 0 Then
-                rowTotal.Cells.AddText(Format(TotalDay(CountTotal), "#,##0.00"), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rowTotal.Cells.AddText(Format(TotalDay(CountTotal), "#,##0.00"), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             Else
-                rowTotal.Cells.AddText("", enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+                rowTotal.Cells.AddText("", enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
             End If
 
             GrandTotal += TotalDay(CountTotal)
@@ -188,7 +188,7 @@ Partial Public Module modConvertToPrintableData
         Next
 
         'Add the total wage
-        rowTotal.Cells.AddText(Format(GrandTotal, "#,##0.00"), enumTextAlignment.Left, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
+        rowTotal.Cells.AddText(Format(GrandTotal, "#,##0.00"), enumTextAlignment.MiddleLeft, clPrintData.enumBorders.None, clPrintData.enumBorders.None, False, Nothing)
 
         secThis.Rows.Add(rowTotal)
 

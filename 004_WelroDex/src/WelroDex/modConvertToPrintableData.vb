@@ -300,5 +300,80 @@ Partial Public Module modConvertToPrintableData
 
     End Function
 
+    Friend Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function AddValues(ByVal a As Object, ByVal b As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.AddValues(a, b)
+    End Function
+
+    Friend Function ConcatArray(ByVal parts As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.ConcatArray(parts)
+    End Function
+
+    Friend Function ConcatFour(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ConcatFour(first, second, third, fourth)
+    End Function
+
+    Friend Function DepartmentCount(ByVal departments As Object) As Integer
+        Return Global.WelroDex.clsSiteFiles.DepartmentCount(departments)
+    End Function
+
+    Friend Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Function GetSplitBreakDifferential(ByVal a As Object) As Integer
+        Return Global.WelroDex.RosterStripAPIv1_0.GetSplitBreakDifferential(a)
+    End Function
+
+    Friend Function GetWeekdayName(ByVal a As Integer, ByVal b As Boolean, ByVal c As FirstDayOfWeek) As Object
+        Return Global.WelroDex.frmNewLookSettingsRoster.GetWeekdayName(a, b, c)
+    End Function
+
+    Friend Function IntToString(ByVal value As Integer) As Object
+        Return Global.WelroDex.Xero.modXero.IntToString(value)
+    End Function
+
+    Friend Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
+
+    Friend Function RoundTo(ByVal a As Double, ByVal b As Integer) As Double
+        Return Global.WelroDex.RosterStripAPIv1_0.RoundTo(a, b)
+    End Function
+
+    Friend Function StaffEntryCount(ByVal entries As Object) As Integer
+        Return Global.WelroDex.clsSiteFiles.StaffEntryCount(entries)
+    End Function
+
+    Friend Function StringToSingle(ByVal a As Object) As Single
+        Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.StringToSingle(a)
+    End Function
+
+    Friend Function ToSingleValue(ByVal a As Object) As Single
+        Return Global.RosterPrinting2.RosterPrintHelper.ToSingleValue(a)
+    End Function
+
+    Friend Function GetRosterBreakMinutes(ByVal target As Object) As Integer
+        Return DirectCast(target, clHoursRoster.clDay).RosterBreakMinutes
+    End Function
+
+    Friend Function GetText(ByVal target As Object) As Object
+        Return DirectCast(target, clPrintData.clTextInfo).Text
+    End Function
+
+    Friend Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Sub SetText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, clPrintData.clTextInfo).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Function FindGroupIndex(ByVal a As Object, ByVal b As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindGroupIndex(a, b)
+    End Function
 End Module
 End Namespace

@@ -139,6 +139,29 @@ Public Module modEnums
         KEYPAY_TIMES
         SAASU
         VIEWPOINT
+        ''' <summary>
+        ''' Formats the code names that the cloud's list (Core.PayrollFormat) does not number: they
+        ''' follow VIEWPOINT, so no setting read from the cloud takes them. NONE is no format.
+        ''' </summary>
+        NONE = -1
+        PAY2G2 = 74
+        Approve_For_Payroll
+        ATTACHE_V7
+        F1
+        MYOB_ACCOUNTRIGHT
+        MYOB_ACCOUNTRIGHT_LIVE
+        MYOB_ESSENTIALS
+        PAYAUTOMATE_MACH1
+        PAYDAY_FILLER
+        PAYROLL_HERO
+        PAY_GLIDE
+        PAY_TO_GO
+        REALTIME
+        SMARTPAY
+        SUN_SYSTEMS
+        XERO_PAYROLL
+        XERO_PAYROLL_UK
+        XERO_RAAS
 
         ''' <summary>
         ''' Set far above the sequential run so later numbering cannot reach it.
@@ -590,6 +613,20 @@ Public Module modEnums
         top_up_days_each_year_worked = 7 ' (+ / - to congregate balance to units specified in Minimum Amount)
         state_based_accrue_weeks_per_year_worked = 8 ' Basically the same as option 5 but has a day of month as well
         nz_accrue_fixed_weeks_per_year_worked = 9 ' ditto as above but in weeks
+        ''' <summary>
+        ''' Bases the code names that the cloud's list (Core.AccrualBasis) does not number; no
+        ''' accrual read from the cloud takes them.
+        ''' </summary>
+        accrue_weeks_per_year_worked = 10
+        accrue_fixed_weeks_per_year_worked
+        nz_accrue_fixed_days_per_year_worked
+        nz_accrue_variable_days_per_year_worked
+        nz_accrue_fixed_hours_per_day_worked
+        nz_accrue_fixed_hours_per_day_not_worked
+        nz_accrue_worked
+        nz_accrue_paid
+        uk_accrue_by_staff_hours_worked
+        uk_accrue_by_site_hours_worked
     End Enum
 
     <Serializable()> _
@@ -637,6 +674,9 @@ Public Module modEnums
         SUBMIT_TIMESHEETS = CInt(2 ^ 2)
         VIEW_FINANCIALS = CInt(2 ^ 3)
     End Enum
+
+    ''' <summary>Joins department names in a printed roster caption.</summary>
+    Public Const LABEL_VERTICAL_BAR As String = " | "
 
 End Module
 

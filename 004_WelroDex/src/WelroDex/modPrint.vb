@@ -7,6 +7,8 @@ Public Module modPrint
 
 	<Serializable> _
 	Public Enum enumTextAlignment
+		' Not set: the cell keeps its row's default alignment.
+		NotSet = -1
 		TopLeft
 		TopCentre
 		TopRight

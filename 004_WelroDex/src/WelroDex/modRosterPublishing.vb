@@ -1,5 +1,5 @@
 Imports System.Reflection
-Imports Roster.Comparison
+Imports RosterComparisons
 Imports RemoteRequests
 
 Namespace WelroDex

@@ -1,7 +1,10 @@
 Namespace WelroDex
 Partial Public Module modSportal
 
+    ' Repeats WhichSportalServer of modSportal.vb (line 310), the copy that is built.
+#If False Then
     Public Property WhichSportalServer As String
+#End If
 
     ' ==============================================================================================
     Public Sub Send_PublicHolidaysToSportal(SiteCode As String, DisableChangesToDataOnServer As Boolean)

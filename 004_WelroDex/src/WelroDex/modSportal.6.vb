@@ -126,10 +126,10 @@ Partial Public Module modSportal
     ' ----------------------------------------------------------------------------------------------------
     Public Function GetSiteInfo() As clLocation
         ' If we are logged into Sportal then get relevant user's login info.
-        Dim ThisLoc As clLocation = Clone(Loc)
-        Dim Server As String = Loc.Server
-        Dim Username As String = Loc.Username
-        Dim InstallCode As String = Loc.InstallCode
+        Dim ThisLoc As clLocation = Clone(AppCredentials)
+        Dim Server As String = AppCredentials.Server
+        Dim Username As String = AppCredentials.Username
+        Dim InstallCode As String = AppCredentials.InstallCode
         ' Any argument at all means arguments 3 and 4 are read too, so fewer than five arguments
         ' raises an exception. Arguments 1 and 2 are not used here.
         If My.Application.CommandLineArgs.Count > 0 Then
@@ -139,7 +139,7 @@ Partial Public Module modSportal
         Else
             Dim IsPayrollBureau As Boolean = GarviDex.ThisLocationIsPayrollBureau
         End If
-        ' Only ThisLoc is changed; Loc's fields are only read.
+        ' Only ThisLoc is changed; AppCredentials's fields are only read.
         ThisLoc.Server = Server
         ThisLoc.InstallCode = InstallCode
         ThisLoc.Username = Username
@@ -203,7 +203,7 @@ Partial Public Module modSportal
             ' Differences are built only when the JSON differs. Otherwise an empty list is
             ' returned.
             If IsChanged Then
-                RosterChanges = Global.Roster.Comparison.RosterComparison.GetRosterDifferencesV2_1(mRosterAPIOrigv2_0, mRosterAPIv2_0, New List(Of String))
+                RosterChanges = Global.RosterComparisons.RosterComparison.GetRosterDifferencesV2_1(mRosterAPIOrigv2_0, mRosterAPIv2_0, New List(Of String))
             End If
         End If ' Not BeingDeleted
         Return RosterChanges

@@ -57,7 +57,7 @@ Partial Public Module modSportal
 
         ' Only staff with rows in the new roster get an entry here. The next loop covers staff who
         ' were removed entirely.
-        iStaffRoster_New = Global.Roster.Comparison.RosterComparison.GroupRowsByStaffV2_1(oNewRoster2_0)
+        iStaffRoster_New = Global.RosterComparisons.RosterComparison.GroupRowsByStaffV2_1(oNewRoster2_0)
 
         For I = 0 To CountSortedItems(iStaffChanges) - 1
             iCode = iStaffChanges.Keys(I)

@@ -468,5 +468,84 @@ Partial Public Module modSportal
 
     Private _dataUtils As Utils
 
+    Friend Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+        Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+    End Function
+
+    Friend Function ConcatFour(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ConcatFour(first, second, third, fourth)
+    End Function
+
+    Friend Function ConcatThree(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ConcatThree(first, second, third)
+    End Function
+
+    Friend Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Function GetNow() As Date
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetNow()
+    End Function
+
+    Friend Function IsDebuggerAttached() As Boolean
+        Return Global.WelroDex.frmNewLookSettingsRoster.IsDebuggerAttached()
+    End Function
+
+    Friend Sub ProcessPendingEvents()
+        Global.Availability.Dialogs.AvailabilityForm.ProcessPendingEvents()
+    End Sub
+
+    Friend Function ReplaceText(ByVal text As Object, ByVal oldValue As Object, ByVal newValue As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ReplaceText(text, oldValue, newValue)
+    End Function
+
+    Friend Function TrimText(ByVal text As Object) As Object
+        Return Global.WelroDex.Xero.modXero.TrimText(text)
+    End Function
+
+    Friend Function GetRosterDepartment(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).Department
+    End Function
+
+    Friend Function GetRosterHours(ByVal target As Object) As Roster2.RosterRecord.TrackedValue
+        Return DirectCast(target, Roster2.RosterRecord).Hours
+    End Function
+
+    Friend Function GetRosterNotes(ByVal target As Object) As Roster2.RosterRecord.TrackedValue
+        Return DirectCast(target, Roster2.RosterRecord).Notes
+    End Function
+
+    Friend Function GetRosterOvertime(ByVal target As Object) As Roster2.RosterRecord.TrackedValue
+        Return DirectCast(target, Roster2.RosterRecord).Overtime
+    End Function
+
+    Friend Function GetRosterRate(ByVal target As Object) As Roster2.RosterRecord.TrackedValue
+        Return DirectCast(target, Roster2.RosterRecord).Rate
+    End Function
+
+    Friend Function GetRosterSiteCode(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).SiteCode
+    End Function
+
+    Friend Function GetRosterStatus(ByVal target As Object) As Roster2.RosterRecord.TrackedValue
+        Return DirectCast(target, Roster2.RosterRecord).Status
+    End Function
+
+    Friend Function GetTotalMinutes(ByVal target As Object) As Integer
+        Return DirectCast(target, clShiftStruct).TotalMinutes
+    End Function
+
+    Friend Function GetUserName3(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).UserName
+    End Function
+
+    Friend Function IsStaffTerminated(ByVal entry As Object) As Boolean
+        Return Global.WelroDex.frmSMSSend.IsStaffTerminated(entry)
+    End Function
 End Module
 End Namespace

@@ -294,5 +294,13 @@ Partial Public Module modSubmitted
         End If
         Return tmp
     End Function
+
+    Friend Function GetSettingByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function GetPath(ByVal paths As Object, ByVal firstKey As Object, ByVal secondKey As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.GetPath(paths, firstKey, secondKey)
+    End Function
 End Module
 End Namespace

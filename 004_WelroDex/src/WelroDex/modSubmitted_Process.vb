@@ -15,9 +15,9 @@ Partial Public Module modSubmitted
         If siteIx = -1 Then Return filter
 
         With _comodFiles.GarviDex.Sites(siteIx)
-            If SiteDialogs.Instance2.ConnectToSite(Nothing, .Server & CStr(GetSettingByIndex(210402)), CStr(GetPath(_comodFiles.Paths, .Server & CStr(GetSettingByIndex(210402)), .SiteName)), .SiteName, .Password, False) Then
+            If StartupHelpers.StartupTasks.ConnectToSite(Nothing, .Server & CStr(GetSettingByIndex(210402)), CStr(GetPath(_comodFiles.Paths, .Server & CStr(GetSettingByIndex(210402)), .SiteName)), .SiteName, .Password, False) Then
                 ReadLocalPubHols(Nothing, False, True, False, filter.PubHols, True, True)
-                SiteDialogs.Instance2.ShowNoMainSite(Nothing, True, False)
+                StartupHelpers.StartupTasks.ShowNoMainSite(Nothing, True, False)
             End If
         End With
 

@@ -14,21 +14,33 @@ Partial Public Class ucChkcombo
     Private _initialDropDownItems As Integer
     Private _isDropped As Boolean
     Private _isStructureUpdated As Boolean
+    ' Repeats the _ShowSelectAll property of ucChkcombo.2.vb (line 153), the copy that is built.
+#If False Then
     Private _showSelectAll As Boolean
+#End If
     Private _isLayoutLocked As Boolean
     Private _totalHeight As Integer
     Private _originalWidth As Integer
+    ' Repeats the _AllowResizing property of ucChkcombo.2.vb (line 143), the copy that is built.
+#If False Then
     Private _allowResizing As Boolean
+#End If
     Private _comboHeight As Integer
     Private _checkedItems As List(Of Object)
     Private _displayText As String
     Private _hasPendingChange As Boolean
+    ' Repeats the _CollapsedHeight property of ucChkcombo.2.vb (line 67), the copy that is built.
+#If False Then
     Private _collapsedHeight As Integer
+#End If
     Private _bottomPanelHeight As Integer
     Private _dataSource As Object
     Private _dropDownOwner As Object
     Private _dropdownLocation As System.Drawing.Point
+    ' Repeats the _CheckOnClick property of ucChkcombo.2.vb (line 37), the copy that is built.
+#If False Then
     Private _checkOnClick As Boolean
+#End If
     Private _borderStyle As System.Windows.Forms.BorderStyle
     Private _isBulkUpdating As Boolean
     Private _autoSize As Boolean

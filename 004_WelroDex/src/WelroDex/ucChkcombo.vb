@@ -32,5 +32,9 @@ Partial Public Class ucChkcombo
             _ChkListBox.Sorted = value
         End Set
     End Property
+
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 End Namespace

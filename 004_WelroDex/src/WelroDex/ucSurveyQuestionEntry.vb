@@ -80,5 +80,8 @@ Partial Public Class ucSurveyQuestionEntry
 
   End Sub
 
+  Friend Shared Function LookupResource(ByVal id As Integer) As Object
+      Return Global.StringTable.StringTable.GetMessageText(id)
+  End Function
 End Class
 End Namespace

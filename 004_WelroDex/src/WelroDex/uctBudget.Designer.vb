@@ -240,21 +240,21 @@ Partial Class uctBudget
         Me.ResumeLayout(False)
 
     End Sub
-    Private WithEvents grpWagesCommands As System.Windows.Forms.GroupBox
-    Private WithEvents chkShowSubtotal As System.Windows.Forms.CheckBox
+    Friend WithEvents grpWagesCommands As System.Windows.Forms.GroupBox
+    Friend WithEvents chkShowSubtotal As System.Windows.Forms.CheckBox
     Private WithEvents lblDollar As System.Windows.Forms.Label
-    Private WithEvents updMaxBudget As System.Windows.Forms.NumericUpDown
+    Friend WithEvents updMaxBudget As System.Windows.Forms.NumericUpDown
     Private WithEvents lblMaxBudget As System.Windows.Forms.Label
-    Private WithEvents radTimesheet As System.Windows.Forms.RadioButton
-    Private WithEvents radDollars As System.Windows.Forms.RadioButton
-    Private WithEvents lblCostPerHour As System.Windows.Forms.Label
-    Private WithEvents lblCostHeading As System.Windows.Forms.Label
-    Private WithEvents lblWeeklyTotal As System.Windows.Forms.Label
-    Private WithEvents lblWeeklyTotalHeading As System.Windows.Forms.Label
-    Private WithEvents pnlCalc As System.Windows.Forms.Panel
-    Private WithEvents lblCalc As System.Windows.Forms.Label
-    Private WithEvents pbrCalc As System.Windows.Forms.ProgressBar
-    Private WithEvents pnlBudget As System.Windows.Forms.Panel
+    Friend WithEvents radTimesheet As System.Windows.Forms.RadioButton
+    Friend WithEvents radDollars As System.Windows.Forms.RadioButton
+    Friend WithEvents lblCostPerHour As System.Windows.Forms.Label
+    Friend WithEvents lblCostHeading As System.Windows.Forms.Label
+    Friend WithEvents lblWeeklyTotal As System.Windows.Forms.Label
+    Friend WithEvents lblWeeklyTotalHeading As System.Windows.Forms.Label
+    Friend WithEvents pnlCalc As System.Windows.Forms.Panel
+    Friend WithEvents lblCalc As System.Windows.Forms.Label
+    Friend WithEvents pbrCalc As System.Windows.Forms.ProgressBar
+    Friend WithEvents pnlBudget As System.Windows.Forms.Panel
     Private WithEvents dgMaximumBudget As System.Windows.Forms.DataGridView
 
 End Class

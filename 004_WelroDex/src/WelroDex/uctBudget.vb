@@ -59,5 +59,48 @@ Partial Public Class uctBudget
     ''' </summary>
     Public grdCosting As Object
 
+    Friend Shared Function GetLocalizedText(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Sub InitialiseSubmittedColumns(ByVal submitted As Object, ByVal group As Object)
+        Global.RosterPrinting2.RosterPrintHelper.InitialiseSubmittedColumns(submitted, group)
+    End Sub
+
+    Friend Shared Function IsRadioChecked(ByVal radio As Object) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsRadioChecked(radio)
+    End Function
+
+    Friend Shared Function GetBudgetPanel(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).pnlBudget
+    End Function
+
+    Friend Shared Function GetCalcLabel(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).lblCalc
+    End Function
+
+    Friend Shared Function GetCostHeadingLabel(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).lblCostHeading
+    End Function
+
+    Friend Shared Function GetDollarLabel(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).lblDollar
+    End Function
+
+    Friend Shared Function GetMaxBudgetLabel(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).lblMaxBudget
+    End Function
+
+    Friend Shared Function GetTimesheetRadio(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).radTimesheet
+    End Function
+
+    Friend Shared Function GetWagesCommandsGroup(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).grpWagesCommands
+    End Function
+
+    Friend Shared Function GetWeeklyTotalHeadingLabel(ByVal target As Object) As Object
+        Return DirectCast(target, uctBudget).lblWeeklyTotalHeading
+    End Function
 End Class
 End Namespace

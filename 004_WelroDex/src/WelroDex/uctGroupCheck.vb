@@ -100,6 +100,18 @@ Public Class uctGroupCheck
         End Set
     End Property
 
+    ''' <summary>
+    ''' The box's tick, as Checked(DoNotFireEvent): box(False) reads or sets it.
+    ''' </summary>
+    Default Public Property Item(ByVal DoNotFireEvent As Boolean) As Boolean
+        Get
+            Return Checked(DoNotFireEvent)
+        End Get
+        Set(value As Boolean)
+            Checked(DoNotFireEvent) = value
+        End Set
+    End Property
+
     Public Property Checked(Optional DoNotFireEvent As Boolean = False) As Boolean
         Get
             Return chkMain.Checked

@@ -254,7 +254,7 @@ Public Class uctNewLookSales
         If Not modRosterPublishing.RosterRepublishOptional(Cloud.Session.modSession.Username) Then
             If RosterUtilsv2_0.modAPIRosterv2_0.Published(r.CurrentRoster) Then
                 If Global.App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
-                    If Global.Roster.Comparison.RosterComparison.HasDifferencesV2_1(r.GeneratedRoster, r.CurrentRoster, Access.AccessibleDepartments()) Then
+                    If Global.RosterComparisons.RosterComparison.HasDifferencesV2_1(r.GeneratedRoster, r.CurrentRoster, Access.AccessibleDepartments()) Then
                         Dim Message As String = ""
                         Message = Message & ""
                         Global.MessageDialogs.MessageBoxCompat.ShowMessage(Me, Message, MsgBoxStyle.OkOnly, Nothing)

@@ -63,7 +63,7 @@ Partial Friend Class uctPays
 
         If mbRosterByEmployee Then
             lblDay = CType(CType(GetControlsCollection(GetShiftParent(Me)), Control.ControlCollection)(CStr(ConcatStrings(ResolveByIndex(774850), IntegerToText(Index)))), Label)
-            If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Dated Then
+            If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 lblDay.Text = Format(App.RosterHelpers.RosterDate.AddDays(miTopVisibleLine + Index), CStr(ResolveByIndex(247290)))
             Else
                 SetLabelText(lblDay, _comodMain.GetWeekdayNameFromIndex(miTopVisibleLine + Index, _comodFiles.GarviDex.StartingWeekDayIndex, False))

@@ -2,7 +2,10 @@ Namespace WelroDex
 Partial Class uctPays
     Inherits UserControl
 
+    ' Repeats NewDepartmentFilter of uctPays.3.vb (line 94), the copy that is built.
+#If False Then
     Public Property NewDepartmentFilter As List(Of String)
+#End If
 
     ''' <summary>
     ''' Counts the rows on the current day that have at least one paid split of non-zero length, and
@@ -148,7 +151,7 @@ Partial Class uctPays
 
             ' Only weekly rosters pass a second formatted date. Other roster types pass an empty
             ' string.
-            If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Weekly Then
+            If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 RaiseEvent DateSelected(Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), "dddd"), Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), ResolveByIndex(219148)))
             Else
                 RaiseEvent DateSelected(Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), "dddd"), "")

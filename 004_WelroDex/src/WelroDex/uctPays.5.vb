@@ -112,13 +112,13 @@ Partial Friend Class uctPays
             ' day because the tabs were cleared first.
             For J = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
                 If AppSettings.ControlHelpers.CaptureInProgress Then
-                    If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Standard Then
+                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                         DateHdg.Add(Format(App.RosterHelpers.RosterDate.AddDays(J), StringTable.GetMessageText(246650)))
                     Else
                         DateHdg.Add(Format(App.RosterHelpers.RosterDate.AddDays(J), CStr(ResolveByIndex(219136))))
                     End If
                 Else
-                    If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Standard Then
+                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                         GetPaysTabControl(Me).TabPages.Add(Format(App.RosterHelpers.RosterDate.AddDays(J), ResolveByIndex(246070)))
                     Else
                         GetPaysTabControl(Me).TabPages.Add(Format(App.RosterHelpers.RosterDate.AddDays(J), CStr(ResolveByIndex(219136))))
@@ -217,7 +217,7 @@ Partial Friend Class uctPays
         ' Only a standard roster checks its start date for a public holiday. Any other roster
         ' passes False to every row.
         IsPubHol = False
-        If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Standard Then
+        If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
             IsPubHol = IsPublicHoliday(App.RosterHelpers.RosterDate, _comodFiles.PubHols, _comodFiles.LocHols, True)
         End If
 

@@ -36,7 +36,7 @@ Partial Class uctPays
         lprtPays = New clPrintData
         lprtSummary = New clPrintData
 
-        lgrpPayGroup = _comodFiles.Groups.GetPayGroup(Now)
+        lgrpPayGroup = _comodFiles.Groups.GetPayGroupAt(Now)
 
         lstrTitle = ""
         lstrMessage = ""

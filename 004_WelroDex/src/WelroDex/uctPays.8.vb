@@ -148,7 +148,7 @@ Partial Friend Class uctPays
     End Function
 
     Public Sub ExtSetRosterByEmployee(ByVal ByEmployee As Boolean)
-        mpayUse = If(RosterHelpers.RosterType = RosterHelpers.RosterType2.ByDate, GetGroupAt(Groups, RosterHelpers.RosterDate), Groups.Current)
+        mpayUse = If(RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER, GetGroupAt(Groups, RosterHelpers.RosterDate), Groups.Current)
         tbcPays.AllowDrag = ByEmployee
         mbRosterByEmployee = ByEmployee
         If mTSStaff Is Nothing Then mTSStaff = RosterHelpers.CurrentStaff
@@ -180,7 +180,7 @@ Partial Friend Class uctPays
 
         ' For date-based rosters both event arguments carry the same date. Otherwise the second
         ' one is empty.
-        If RosterHelpers.RosterType = RosterHelpers.RosterType2.ByDate Then
+        If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
             RaiseEvent DateSelected(Format(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex), ""), Format(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex), ""))
         Else
             RaiseEvent DateSelected(Format(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex), ""), "")

@@ -58,7 +58,7 @@ Partial Friend Class uctPays
 
                 If I < SHIFT_SELECTOR_COUNT Then
 
-                    If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Standard Then
+                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                         IsPublicHoliday(App.RosterHelpers.RosterDate.AddDays(I), PubHols, LocHols, True)
                     End If
 
@@ -74,7 +74,7 @@ Partial Friend Class uctPays
 
         Else
 
-            If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Standard Then
+            If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 IsPublicHoliday(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True)
             End If
 
@@ -96,7 +96,7 @@ Partial Friend Class uctPays
                 ' empty period lists, so no public holiday parts apply to them.
                 For iDay = 0 To 13
 
-                    If App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Standard Then
+                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                         mSubmitted.DayPHParts(iDay) = GetDaysParts(App.RosterHelpers.RosterDate.AddDays(iDay), PubHols, LocHols, True, Nothing)
                     Else
                         mSubmitted.DayPHParts(iDay) = New List(Of clPeriod)

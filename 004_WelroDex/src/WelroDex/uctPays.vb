@@ -123,5 +123,108 @@ Partial Friend Class uctPays
         MyBase.Dispose(disposing)
     End Sub
 
+    Friend Shared Function ResolveByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetStaffEntryCount(ByVal a As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.GetStaffEntryCount(a)
+    End Function
+
+    Friend Shared Function GetTransparentColor() As Color
+        Return Global.WelroDex.frmLorvoNoConfig.GetTransparentColor()
+    End Function
+
+    Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
+    End Function
+
+    Friend Shared Sub SetCheckBoxChecked(ByVal target As Object, ByVal value As Boolean)
+        Global.App.RosterSelection.DayGroupForm.SetCheckBoxChecked(target, value)
+    End Sub
+
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+        Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+    End Sub
+
+    Friend Shared Sub SetLabelText(ByVal target As Object, ByVal value As Object)
+        Global.WelroDex.frmLorvoNoConfig.SetLabelText(target, value)
+    End Sub
+
+    Friend Shared Function WhiteColour() As Color
+        Return Global.WelroDex.frmNewLookImportDepartmentsAndRoles.WhiteColour()
+    End Function
+
+    Friend Shared Function GetClockCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clPays.clClock)).Count
+    End Function
+
+    Friend Shared Function GetGroupCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clGroups.clGroup)).Count
+    End Function
+
+    Friend Shared Function GetHoursRadioButton(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).radHours
+    End Function
+
+    Friend Shared Function GetHoursTabPage(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).tabHours
+    End Function
+
+    Friend Shared Function GetIncludeWorkedHoursOnlyCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).chkIncludeWorkedHoursOnly
+    End Function
+
+    Friend Shared Function GetPaysTabControl(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).tbcPays
+    End Function
+
+    Friend Shared Function GetRosterScrollBar(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).vscRoster
+    End Function
+
+    Friend Shared Function GetSplitColumnMinutesCount(ByVal target As Object) As Integer
+        Return DirectCast(target, clSubmitted.clPaidSplit).SplitColumnMinutesCount
+    End Function
+
+    Friend Shared Function GetSummaryListView(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).lvwSummary
+    End Function
+
+    Friend Shared Sub SetRosterScrollBar(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctPays).vscRoster = DirectCast(value, VScrollBar)
+    End Sub
+
+    Friend Shared Sub SetSummaryListView(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctPays).lvwSummary = DirectCast(value, ListView)
+    End Sub
+
+    Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetSelectedTab(ByVal target As Object) As Object
+        Return DirectCast(target, TabControl).SelectedTab
+    End Function
+
+    Friend Shared Function GetSplitCount(ByVal target As Object) As Integer
+        Return DirectCast(target, List(Of clPays.clSplit)).Count
+    End Function
 End Class
 End Namespace

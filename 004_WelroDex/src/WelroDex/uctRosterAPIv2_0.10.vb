@@ -4,7 +4,10 @@ Namespace WelroDex
 Partial Friend Class uctRosterAPIv2_0
     Inherits UserControl
     Implements frmStaffSelect_API.iParent, RosterForms.RosterForm.ILeaveView, RosterDayPicker.DayPickerForm.IDayCopyTarget, ReportLibrary.DayRosterForm.IRosterCopier
+    ' Repeats DateSelected of uctRosterAPIv2_0.vb (line 38), the copy that is built.
+#If False Then
     Public Event DateSelected As RosterForms.RosterForm.ILeaveView.DateSelectedHandler Implements RosterForms.RosterForm.ILeaveView.DateSelected
+#End If
 
     Private Sub RefreshFilteredRowCount()
         Dim bConfirmed As Boolean
@@ -146,7 +149,7 @@ Partial Friend Class uctRosterAPIv2_0
     Private Sub RefreshMe(RefillCostSubmitted As Boolean, Optional StartIndex As Integer = 0, Optional JustSelectedStaffCodes As List(Of String) = Nothing)
         ' While this flag is set, the whole refresh is skipped.
         If Not mbBlockCallsToRefreshMe Then
-            mpayUse = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(If(App.RosterHelpers.RosterType = modEnums.enumRosterType.Normal, _comodFiles.Groups.GetPayGroupAt(App.RosterHelpers.RosterDate), _comodFiles.Groups.Current))
+            mpayUse = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(If(App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER, _comodFiles.Groups.GetPayGroupAt(App.RosterHelpers.RosterDate), _comodFiles.Groups.Current))
             RefreshDailyNotes()
             ' The child ratio makes sense for no department or one department. Two or more hide
             ' it.
@@ -188,7 +191,7 @@ Partial Friend Class uctRosterAPIv2_0
                     RecalcScrollMax()
                 End If
 
-                If App.RosterHelpers.RosterType = modEnums.enumRosterType.Normal Then
+                If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                     ' The second text is sent only for normal rosters. Other roster types send an
                     ' empty string.
                     RaiseEvent DateSelected(Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), StringTable.StringTable.GetMessageText(246184)), Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), StringTable.StringTable.GetMessageText(219148)))

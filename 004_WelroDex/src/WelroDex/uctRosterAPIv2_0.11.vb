@@ -126,14 +126,14 @@ AllowStaffMemberToBeDisplayed:
         End If
         ' Normal rosters cost against the pay group chosen above; other roster types always use
         ' the current group.
-        mtshCost.PayGroups = If(RosterHelpers.RosterType = modEnums.enumRosterType.Normal, ConvertOldPayGroup(paygrpUse), ConvertOldPayGroup(Groups.Current))
+        mtshCost.PayGroups = If(RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER, ConvertOldPayGroup(paygrpUse), ConvertOldPayGroup(Groups.Current))
 
         ' All 14 days are reset with empty shift lists and public holiday parts, whether or not
         ' the roster is fortnightly.
         For iDay = 0 To 13
             dteDay = RosterHelpers.RosterDate.AddDays(iDay)
             mtshCost.Days(dteDay).Shifts = New APIIDList(Of Timesheet.Shift)
-            If RosterHelpers.RosterType = modEnums.enumRosterType.Normal Then
+            If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 mtshCost.Days(dteDay).PHParts = GetPHPartsForDay(dteDay, PubHols, LocHols, True, Nothing)
             End If
         Next

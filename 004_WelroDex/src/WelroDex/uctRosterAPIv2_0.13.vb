@@ -42,7 +42,7 @@ Partial Friend Class uctRosterAPIv2_0
         'Get the pay group to use
         '-------------------------------------------------------------------------------------------------------------------------------------
 
-        mpayUse = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(CType(If(RosterHelpers.RosterType = enumRosterType.Actual, _
+        mpayUse = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(CType(If(RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER, _
                                                                                               GetGroupAtPeriodStart(Groups, RosterHelpers.RosterDate), _
                                                                                               Groups.Current), clGroups.clPayGroup))
 
@@ -93,7 +93,7 @@ Partial Friend Class uctRosterAPIv2_0
                     Dim dte As Date = RosterHelpers.RosterDate.AddDays(d)
 
                     'Get the PH Parts for this day
-                    If RosterHelpers.RosterType = enumRosterType.Actual Then
+                    If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                         mtshCost.Days(dte).PHParts = GetPHPartsForDay(dte, PubHols, LocHols, True, Nothing)
                     Else
                         ' Rosters that are not Actual always get an empty list, so they show no
@@ -107,7 +107,7 @@ Partial Friend Class uctRosterAPIv2_0
                     ' strip.
                     If d < SHIFT_SELECTOR_COUNT Then
 
-                        If RosterHelpers.RosterType = enumRosterType.Actual Then
+                        If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                             IsPublicHoliday(dte, PubHols, LocHols, True)
                         End If
 
@@ -153,7 +153,7 @@ Partial Friend Class uctRosterAPIv2_0
 
             txtDailyNotes.Refresh()
 
-            If RosterHelpers.RosterType = enumRosterType.Actual Then
+            If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                 IsPublicHoliday(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True)
             End If
 
@@ -182,7 +182,7 @@ Partial Friend Class uctRosterAPIv2_0
 
                         dteDay = RosterHelpers.RosterDate.AddDays(d)
 
-                        If RosterHelpers.RosterType = enumRosterType.Actual Then
+                        If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                             mtshCost.Days(dteDay).PHParts = GetPHPartsForDay(dteDay, PubHols, LocHols, True, Nothing)
                         Else
                             mtshCost.Days(dteDay).PHParts = New List(Of Timesheet.PHPart)

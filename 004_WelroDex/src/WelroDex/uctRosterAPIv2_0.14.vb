@@ -9,7 +9,10 @@ Namespace WelroDex
         Inherits System.Windows.Forms.UserControl
         Implements frmStaffSelect_API.IParent, RosterForms.RosterForm.ILeaveView, RosterDayPicker.DayPickerForm.IDayCopyTarget, ReportLibrary.DayRosterForm.IRosterCopier
 
+        ' Repeats Changed of uctRosterAPIv2_0.vb (line 36), the copy that is built.
+#If False Then
         Public Event Changed As RosterForms.RosterForm.ILeaveView.ChangedHandler Implements RosterForms.RosterForm.ILeaveView.Changed
+#End If
 
         Private Sub RosterStrip_SelectionChanged(ByVal Sender As Object)
             Dim btn As Button = New Button

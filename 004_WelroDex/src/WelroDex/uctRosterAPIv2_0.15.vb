@@ -10,7 +10,10 @@ Partial Friend Class uctRosterAPIv2_0
 
 #Region "Common Local Variables"
 
+    ' Repeats Changed of uctRosterAPIv2_0.vb (line 36), the copy that is built.
+#If False Then
     Public Event Changed As RosterForms.RosterForm.ILeaveView.ChangedHandler Implements RosterForms.RosterForm.ILeaveView.Changed
+#End If
 
 #End Region
 

@@ -9,7 +9,10 @@ Partial Friend Class uctRosterAPIv2_0
     Implements RosterDayPicker.DayPickerForm.IDayCopyTarget
     Implements ReportLibrary.DayRosterForm.IRosterCopier
 
+    ' Repeats Changed of uctRosterAPIv2_0.vb (line 36), the copy that is built.
+#If False Then
     Public Event Changed As RosterForms.RosterForm.ILeaveView.ChangedHandler Implements RosterForms.RosterForm.ILeaveView.Changed
+#End If
 
     Private Sub RosterStrip_ActionClicked(ByVal Sender As Object)
 

@@ -15,6 +15,8 @@ Partial Friend Class uctRosterAPIv2_0
     Public WithEvents lblChildCount As System.Windows.Forms.Label
     Public WithEvents updChildrenPerDay As System.Windows.Forms.NumericUpDown
 
+    ' Repeats the ILeaveView events of uctRosterAPIv2_0.vb (lines 36-44), the copies that are built.
+#If False Then
     ''' <summary>
     ''' Each event fulfils the ILeaveView contract, so a host holding only that interface can
     ''' subscribe; changing a handler type or dropping an Implements clause breaks that contract.
@@ -25,6 +27,7 @@ Partial Friend Class uctRosterAPIv2_0
     Public Event TabSelected As RosterForms.RosterForm.ILeaveView.RefreshHandler Implements RosterForms.RosterForm.ILeaveView.TabSelected
     Public Event NeedsClose As RosterForms.RosterForm.ILeaveView.NeedsCloseHandler Implements RosterForms.RosterForm.ILeaveView.NeedsClose
     Public Event TextValueChanged As RosterForms.RosterForm.ILeaveView.TextValueChangedHandler Implements RosterForms.RosterForm.ILeaveView.TextValueChanged
+#End If
 
 End Class
 End Namespace

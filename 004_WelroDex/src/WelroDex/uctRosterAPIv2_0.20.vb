@@ -45,7 +45,7 @@ Partial Class uctRosterAPIv2_0
                 lsReadOnlyReason = "This roster has been " & If(RosterHelpers.RosterType = enumRosterType.TEMPLATE, "locked", "confirmed") & "; click the " & If(RosterHelpers.RosterType = enumRosterType.TEMPLATE, "locked", "confirmed") & " to enable editing"
             End If
 
-            If RosterHelpers.RosterType = enumRosterType.ROSTER Then
+            If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
 
                 '------------------------------------------------------------------------------
                 'Staff and roster by employee will all be on one line, in the one roster day
@@ -123,7 +123,7 @@ Partial Class uctRosterAPIv2_0
 
                 mroShift(ControlIndex).SetDeptLock()
 
-                If RosterHelpers.RosterType = enumRosterType.ROSTER Then
+                If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                     Call IsPubHol(RosterHelpers.RosterDate.AddDays(miTopVisibleLine + ControlIndex), PubHols, LocHols, True)
                 End If
 
@@ -349,7 +349,7 @@ Partial Class uctRosterAPIv2_0
 
                     mroShift(ControlIndex).SetDeptLock()
 
-                    If RosterHelpers.RosterType = enumRosterType.ROSTER Then
+                    If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                         Call IsPubHol(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True)
                     End If
 

@@ -117,7 +117,7 @@ Partial Friend Class uctRosterAPIv2_0
         Dim sAllProblems As String = ""
         Dim lstSplitRoles As New List(Of String)
 
-        If RosterHelpers.RosterType = modEnums.enumRosterType.Roster Then
+        If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
 
             '------------------------------
             'check availability

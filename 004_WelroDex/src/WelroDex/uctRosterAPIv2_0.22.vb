@@ -4,7 +4,10 @@ Namespace WelroDex
 Partial Friend Class uctRosterAPIv2_0
 	Inherits System.Windows.Forms.UserControl
 
+	' Repeats Changed of uctRosterAPIv2_0.vb (line 36), the copy that is built.
+#If False Then
 	Public Event Changed As RosterForms.RosterForm.ILeaveView.ChangedHandler Implements RosterForms.RosterForm.ILeaveView.Changed
+#End If
 
 	Private Sub btnStaff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Dim btn As System.Windows.Forms.Button = sender

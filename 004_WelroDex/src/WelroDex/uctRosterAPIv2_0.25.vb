@@ -116,7 +116,7 @@ Partial Class uctRosterAPIv2_0
                     If tDestinationShift.StaffCode <> "" Then
                         ' Around-the-clock rosters can have hours that run into the next or
                         ' previous day, so those hours are removed from the copy.
-                        If RosterHelpers.RosterType = modEnums.enumRosterType.Roster AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
+                        If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
                             Dim PrevDayShift As Roster.Shift = GetPrevDayInfo(tDestinationShift.StaffCode, Me.CurrentDayIndex)
                             RosterHelpers.SubtractListSplits(tDestinationShift.Splits, PrevDayShift.Splits)
                             Dim NextDayShift As Roster.Shift = GetNextDayInfo(tDestinationShift.StaffCode, GetCurrentDayIndex())

@@ -84,7 +84,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         ' Non-actual rosters name the weekday. Actual rosters show the real calendar date of the
         ' current day.
-        If App.RosterHelpers.RosterType <> modEnums.enumRosterType.Actual Then
+        If App.RosterHelpers.RosterType <> modEnums.enumRosterType.NORMAL_ROSTER Then
             If msNewDepartmentFilter.Count = 0 Then
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me.ParentForm, StringTable.StringTable.GetMessageText(1007338) & _comodMain.GetWeekdayNameFromIndex(GetCurrentDayIndex(), _comodFiles.GarviDex.StartingWeekDayIndex, False) & StringTable.StringTable.GetMessageText(17374), MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then Exit Sub
             Else

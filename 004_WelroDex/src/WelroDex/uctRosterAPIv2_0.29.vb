@@ -158,7 +158,7 @@ Partial Class uctRosterAPIv2_0
         Else
 
             bIsHoliday = False
-            If App.RosterHelpers.RosterType = modEnums.enumRosterType.ROSTER Then
+            If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 bIsHoliday = _comodMain.IsPublicHoliday(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), _comodFiles.PubHols, _comodFiles.LocHols, True)
             End If
 

@@ -6,7 +6,10 @@ Partial Class uctRosterAPIv2_0
     Implements RosterDayPicker.DayPickerForm.IDayCopyTarget
     Implements ReportLibrary.DayRosterForm.IRosterCopier
 
+    ' Repeats UpdateAlerts of uctRosterAPIv2_0.vb (line 44), the copy that is built.
+#If False Then
     Public Event UpdateAlerts As RosterForms.RosterForm.ILeaveView.UpdateAlertsHandler Implements RosterForms.RosterForm.ILeaveView.UpdateAlerts
+#End If
 
 #Region "Form level variables"
 #End Region
@@ -20,7 +23,7 @@ Partial Class uctRosterAPIv2_0
         If _comodFiles.GarviDex.AllowFinalisingRosters = False Then Return False
         ' Only ROSTER and TEMPLATE types read mRoster, so mRoster must be set for them. Every
         ' other roster type reports False.
-        If App.RosterHelpers.RosterType = modEnums.enumRosterType.ROSTER OrElse App.RosterHelpers.RosterType = modEnums.enumRosterType.TEMPLATE Then Return mRoster.Finalised Else Return False
+        If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER OrElse App.RosterHelpers.RosterType = modEnums.enumRosterType.TEMPLATE Then Return mRoster.Finalised Else Return False
     End Function
 
     ''' <summary>

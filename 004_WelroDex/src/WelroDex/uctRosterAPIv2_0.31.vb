@@ -7,10 +7,13 @@ Partial Friend Class uctRosterAPIv2_0
     Implements frmStaffSelect_API.iParent, RosterForms.RosterForm.ILeaveView, RosterDayPicker.DayPickerForm.IDayCopyTarget, ReportLibrary.DayRosterForm.IRosterCopier
 
 #Region "Events"
+    ' Repeats Changed, SetSortAndDateVisibility, DateSelected and TabSelected of uctRosterAPIv2_0.vb (lines 36-39), the copies that are built.
+#If False Then
     Public Event Changed As RosterForms.RosterForm.ILeaveView.ChangedHandler Implements RosterForms.RosterForm.ILeaveView.Changed
     Public Event SetSortAndDateVisibility As RosterForms.RosterForm.ILeaveView.SetSortAndDateVisibilityHandler Implements RosterForms.RosterForm.ILeaveView.SetSortAndDateVisibility
     Public Event DateSelected As RosterForms.RosterForm.ILeaveView.DateSelectedHandler Implements RosterForms.RosterForm.ILeaveView.DateSelected
     Public Event TabSelected As RosterForms.RosterForm.ILeaveView.RefreshHandler Implements RosterForms.RosterForm.ILeaveView.TabSelected
+#End If
 #End Region
 
 #Region "Constants"
@@ -89,7 +92,7 @@ Partial Friend Class uctRosterAPIv2_0
             InitialiseRosterAndTimeStrips(True)
 
             ' Only Standard rosters raise a second date heading; other types pass an empty string.
-            If App.RosterHelpers.RosterType = modEnums.enumRosterType.Standard Then
+            If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 RaiseEvent DateSelected(Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), StringTable.StringTable.GetMessageText(246184)), Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), LookupByIndex(219148)))
             Else
                 RaiseEvent DateSelected(Format(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), LookupByIndex(246184)), "")

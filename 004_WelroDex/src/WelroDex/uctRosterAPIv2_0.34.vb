@@ -5,8 +5,11 @@ Partial Class uctRosterAPIv2_0
     Inherits System.Windows.Forms.UserControl
     Implements frmStaffSelect_API.iParent, RosterForms.RosterForm.ILeaveView, RosterDayPicker.DayPickerForm.IDayCopyTarget, ReportLibrary.DayRosterForm.IRosterCopier
 
+    ' Repeats Changed and UpdateAlerts of uctRosterAPIv2_0.vb (lines 36 and 44), the copies that are built.
+#If False Then
     Public Event Changed As RosterForms.RosterForm.ILeaveView.ChangedHandler Implements RosterForms.RosterForm.ILeaveView.Changed
     Public Event UpdateAlerts As RosterForms.RosterForm.ILeaveView.UpdateAlertsHandler Implements RosterForms.RosterForm.ILeaveView.UpdateAlerts
+#End If
 
     ''' <summary>
     ''' Height is one staff strip plus 1, then one strip per department the user may see, plus 30

@@ -6,7 +6,10 @@ Partial Friend Class uctRosterAPIv2_0
     Implements frmStaffSelect_API.iParent, RosterForms.RosterForm.ILeaveView, RosterDayPicker.DayPickerForm.IDayCopyTarget, ReportLibrary.DayRosterForm.IRosterCopier
 
 
+    ' Repeats TextValueChanged of uctRosterAPIv2_0.vb (line 41), the copy that is built.
+#If False Then
     Public Event TextValueChanged As RosterForms.RosterForm.ILeaveView.TextValueChangedHandler Implements RosterForms.RosterForm.ILeaveView.TextValueChanged
+#End If
 
 
 #Region "Additional Functions"
@@ -110,7 +113,7 @@ Partial Friend Class uctRosterAPIv2_0
 
 
     Protected Sub LoadEightOrFourWeekBaseTS() Implements RosterForms.RosterForm.ILeaveView.LoadEightOrFourWeekBaseTS
-        Dim def As PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(_comodFiles.Groups.PayGroups.PeekPayGroup(mRoster.LowerDate))
+        Dim def As PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(mRoster.LowerDate))
         ' The end date is inclusive: +13 covers 14 days for a fortnightly roster and +6 covers 7
         ' days for a weekly one.
         mEightOrFourWeekBaseTS = TimesheetUtilsv2_0.modAPITimesheetv2_0.GetEightWeekOrFourWeekOr2WeekBaseTS_NEW(_comodMain.BridaToAPIv2_0, mRoster.LowerDate,

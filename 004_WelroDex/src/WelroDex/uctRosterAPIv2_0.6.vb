@@ -53,7 +53,7 @@ Partial Friend Class uctRosterAPIv2_0
         mlblShiftCost = New Label(SHIFT_SELECTOR_COUNT - 1) {}
 
         ' make sure the pay use filter is pointed to the correct pay group
-        mpayUse = CType(ConvertOldPayGroup(If(App.RosterHelpers.RosterType = modEnums.enumRosterType.Standard, GetGroupAtPeriodStart(Groups, App.RosterHelpers.RosterDate), Groups.Current)), ObsaTo.Core.PayGroup)
+        mpayUse = CType(ConvertOldPayGroup(If(App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER, GetGroupAtPeriodStart(Groups, App.RosterHelpers.RosterDate), Groups.Current)), ObsaTo.Core.PayGroup)
 
         If Not AppSettings.ControlHelpers.CaptureInProgress Then
             tbcRoster.TabPages.Clear()
@@ -140,7 +140,7 @@ Partial Friend Class uctRosterAPIv2_0
             ' one tab per day
             For iDay = 0 To If(GarviDex.FortnightlyRoster, 13, 6)
                 If AppSettings.ControlHelpers.CaptureInProgress Then
-                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.Standard Then
+                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                         ' Standard rosters use a different date format in capture mode than on tab
                         ' pages. Other roster types use the same format in both modes.
                         lstTabNames.Add(Format(App.RosterHelpers.RosterDate.AddDays(iDay), StringTable.StringTable.GetMessageText(246650)))
@@ -148,7 +148,7 @@ Partial Friend Class uctRosterAPIv2_0
                         lstTabNames.Add(Format(App.RosterHelpers.RosterDate.AddDays(iDay), StringTable.StringTable.GetMessageText(219136)))
                     End If
                 Else
-                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.Standard Then
+                    If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                         tbcRoster.TabPages.Add(Format(App.RosterHelpers.RosterDate.AddDays(iDay), StringTable.StringTable.GetMessageText(246070)))
                     Else
                         tbcRoster.TabPages.Add(Format(App.RosterHelpers.RosterDate.AddDays(iDay), StringTable.StringTable.GetMessageText(219136)))
@@ -251,7 +251,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         blnPublicHoliday = False
         ' Only the period's first date is checked, and every row receives that one flag.
-        If App.RosterHelpers.RosterType = modEnums.enumRosterType.Standard Then
+        If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
             blnPublicHoliday = IsPublicHoliday(App.RosterHelpers.RosterDate, PubHols, LocHols, True)
         End If
 

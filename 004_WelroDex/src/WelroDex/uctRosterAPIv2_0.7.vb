@@ -10,8 +10,11 @@ Namespace WelroDex
 #End Region
 
 #Region "Controls"
+        ' Repeats pnlStaffCount and btnExpandStaffStrip of uctRosterAPIv2_0.vb (lines 142-144), the WithEvents copies that are built.
+#If False Then
         Private Property pnlStaffCount As Panel
         Private Property btnExpandStaffStrip As Button
+#End If
 #End Region
 
 #Region "Methods Specific to workplan roster"

@@ -21,17 +21,17 @@ Partial Friend Class uctRosterAPIv2_0
 
         ' Nothing is printed when no tab is selected or when the report cannot be built.
         If Not tbcRoster.SelectedTab Is Nothing Then
-            If RosterPrinting2.RosterPrintHelper.TryBuildRosterReport(PassedForm, RosterDates2.DateTimeProvider.CurrentStaff, RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(RosterDates2.DateTimeProvider.RosterDate, mRoster), SendByDepartment, TwoPagesWide, Week1, Week2, tbcRoster.SelectedTab.Name = tabHours.Name, RosterDates2.DateTimeProvider.RotationWeek2, RosterDates2.DateTimeProvider.RosterType, RosterDates2.DateTimeProvider.DepartmentFilter, False, False, Nothing, CStr(RosterDates2.DateTimeProvider.RosterDate), msNewDepartmentFilter, FirstDate, LastDate, False) Then
+            If RosterPrinting2.RosterPrintHelper.TryBuildRosterReport(PassedForm, App.RosterHelpers.CurrentStaff, RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(App.RosterHelpers.RosterDate, mRoster), SendByDepartment, TwoPagesWide, Week1, Week2, tbcRoster.SelectedTab.Name = tabHours.Name, App.RosterHelpers.RotationWeek2, App.RosterHelpers.RosterType, App.RosterHelpers.DepartmentFilter, False, False, Nothing, CStr(App.RosterHelpers.RosterDate), msNewDepartmentFilter, FirstDate, LastDate, False) Then
                 ' The hours tab prints the Week1 data built above, while the roster tab lets the
                 ' print form request data per layout.
                 If tbcRoster.SelectedTab.Name = tabHours.Name Then
                     ' Both print forms take the same argument list. CaptureInProgress only decides
                     ' which of the two is shown.
-                    If DesignerHelpers.ExternalProvider.CaptureInProgress Then
-                        Dim frm As New PayrollPrinting.PrintOptionsForm(RosterDates2.DateTimeProvider.HeaderTitle, RosterDates2.DateTimeProvider.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(217854), LastDate, Week1, False, TwoPagesWide, Nothing, Nothing, "", PassedForm, False, False, "", True, True, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
+                    If AppSettings.ControlHelpers.CaptureInProgress Then
+                        Dim frm As New PayrollPrinting.PrintOptionsForm(App.RosterHelpers.HeaderTitle, App.RosterHelpers.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(217854), LastDate, Week1, False, TwoPagesWide, Nothing, Nothing, "", PassedForm, False, False, "", True, True, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
                         frm.ShowDialog(Me)
                     Else
-                        Dim frm As New RosterPrinting.RosterPrintForm(RosterDates2.DateTimeProvider.HeaderTitle, RosterDates2.DateTimeProvider.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(217854), LastDate, Week1, False, TwoPagesWide, Nothing, Nothing, "", PassedForm, False, False, "", True, True, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
+                        Dim frm As New RosterPrinting.RosterPrintForm(App.RosterHelpers.HeaderTitle, App.RosterHelpers.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(217854), LastDate, Week1, False, TwoPagesWide, Nothing, Nothing, "", PassedForm, False, False, "", True, True, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
                         frm.ShowDialog(Me)
                     End If
                 Else
@@ -42,11 +42,11 @@ Partial Friend Class uctRosterAPIv2_0
                         End If
                     End If
 
-                    If DesignerHelpers.ExternalProvider.CaptureInProgress = True Then
+                    If AppSettings.ControlHelpers.CaptureInProgress = True Then
                         ' The department list and its option are passed only when a filter is set
                         ' and printing is not by department. Break data is included only when
                         ' PrintRosterBreaks is on.
-                        Dim frm As New PayrollPrinting.PrintOptionsForm(RosterDates2.DateTimeProvider.HeaderTitle, RosterDates2.DateTimeProvider.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(619104), LastDate, New clPrintData, True, TwoPagesWide, New clPrintData, If(_comodFiles.GarviDex.Custom.PrintRosterBreaks, New clPrintData, Nothing), "", PassedForm, msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, True, StringResources2.StringTable.GetMessageText(1005874), True, True, False, False, If(msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, msNewDepartmentFilter, Nothing), True, If(mbRosterByEmployee, IxmezoCode, ""), If(mbRosterByEmployee, _comodFiles.GlobalSettings.Roster.RosterByEmployeeFooterText, ""), mbRosterByEmployee, RosterDates2.DateTimeProvider.RosterType)
+                        Dim frm As New PayrollPrinting.PrintOptionsForm(App.RosterHelpers.HeaderTitle, App.RosterHelpers.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(619104), LastDate, New clPrintData, True, TwoPagesWide, New clPrintData, If(_comodFiles.GarviDex.Custom.PrintRosterBreaks, New clPrintData, Nothing), "", PassedForm, msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, True, StringResources2.StringTable.GetMessageText(1005874), True, True, False, False, If(msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, msNewDepartmentFilter, Nothing), True, If(mbRosterByEmployee, IxmezoCode, ""), If(mbRosterByEmployee, _comodFiles.GlobalSettings.Roster.RosterByEmployeeFooterText, ""), mbRosterByEmployee, App.RosterHelpers.RosterType)
                         ' The roster tab opens with empty print data. The real data is built by
                         ' frmPrint_CheckDepartmentOptions whenever the chosen layout or
                         ' departments change.
@@ -59,7 +59,7 @@ Partial Friend Class uctRosterAPIv2_0
                         frm.RemoveRosterChangedHandler(New RosterPrinting.RosterPrintForm.ExportHandler(AddressOf frmPrint_CheckDepartmentOptions))
                         frm.RemovePrintRequestHandler(New RosterPrinting.RosterPrintForm.PrintRequestHandler(AddressOf RosterPrinting2.RosterPrintHelper.PromptEmployeeRosterSelection))
                     Else
-                        Dim frm As New RosterPrinting.RosterPrintForm(RosterDates2.DateTimeProvider.HeaderTitle, RosterDates2.DateTimeProvider.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(619104), LastDate, New clPrintData, True, TwoPagesWide, New clPrintData, If(_comodFiles.GarviDex.Custom.PrintRosterBreaks, New clPrintData, Nothing), "", PassedForm, msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, True, StringResources2.StringTable.GetMessageText(1005874), True, True, False, False, If(msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, msNewDepartmentFilter, Nothing), True, If(mbRosterByEmployee, IxmezoCode, ""), If(mbRosterByEmployee, _comodFiles.GlobalSettings.Roster.RosterByEmployeeFooterText, ""), mbRosterByEmployee, RosterDates2.DateTimeProvider.RosterType)
+                        Dim frm As New RosterPrinting.RosterPrintForm(App.RosterHelpers.HeaderTitle, App.RosterHelpers.HeaderSubtitle, FirstDate, StringResources2.StringTable.GetMessageText(619104), LastDate, New clPrintData, True, TwoPagesWide, New clPrintData, If(_comodFiles.GarviDex.Custom.PrintRosterBreaks, New clPrintData, Nothing), "", PassedForm, msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, True, StringResources2.StringTable.GetMessageText(1005874), True, True, False, False, If(msNewDepartmentFilter.Count > 0 AndAlso Not SendByDepartment, msNewDepartmentFilter, Nothing), True, If(mbRosterByEmployee, IxmezoCode, ""), If(mbRosterByEmployee, _comodFiles.GlobalSettings.Roster.RosterByEmployeeFooterText, ""), mbRosterByEmployee, App.RosterHelpers.RosterType)
                         frm.AddRosterChangedHandler(New RosterPrinting.RosterPrintForm.ExportHandler(AddressOf frmPrint_CheckDepartmentOptions))
                         frm.AddPrintRequestHandler(New RosterPrinting.RosterPrintForm.PrintRequestHandler(AddressOf RosterPrinting2.RosterPrintHelper.PromptEmployeeRosterSelection))
                         frm.ShowDialog(Me)
@@ -85,25 +85,25 @@ Partial Friend Class uctRosterAPIv2_0
         End If
 
         ' The roster is converted once, and the same object feeds both weeks below.
-        Dim r As clRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(RosterDates2.DateTimeProvider.RosterDate, mRoster)
+        Dim r As clRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(App.RosterHelpers.RosterDate, mRoster)
 
         If IsCompact Then
-            NewPrintData = ConvertShortRosterData(modSession.Username, RosterDates2.DateTimeProvider.RosterDate, r, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, RosterDates2.DateTimeProvider.RosterType = enumRosterType.ROTATING_ROSTER, RosterDates2.DateTimeProvider.RotationWeek2, RosterDates2.DateTimeProvider.RosterType = enumRosterType.TEMPLATE, RosterDates2.DateTimeProvider.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, False, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, RosterDates2.DateTimeProvider.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames)
+            NewPrintData = ConvertShortRosterData(modSession.Username, App.RosterHelpers.RosterDate, r, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, App.RosterHelpers.RosterType = enumRosterType.ROTATING_ROSTER, App.RosterHelpers.RotationWeek2, App.RosterHelpers.RosterType = enumRosterType.TEMPLATE, App.RosterHelpers.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, False, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, App.RosterHelpers.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames)
 
             ' For a fortnightly roster, week 2 starts 7 days later from r.GetWeek2 and is appended
             ' after week 1. The argument that is False for week 1 is True for week 2.
             If _comodFiles.GarviDex.FortnightlyRoster Then
-                NewPrintData.Append(ConvertShortRosterData(modSession.Username, RosterDates2.DateTimeProvider.RosterDate.AddDays(7), r.GetWeek2, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, RosterDates2.DateTimeProvider.RosterType = enumRosterType.ROTATING_ROSTER, RosterDates2.DateTimeProvider.RotationWeek2, RosterDates2.DateTimeProvider.RosterType = enumRosterType.TEMPLATE, RosterDates2.DateTimeProvider.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, True, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, RosterDates2.DateTimeProvider.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames))
+                NewPrintData.Append(ConvertShortRosterData(modSession.Username, App.RosterHelpers.RosterDate.AddDays(7), r.GetWeek2, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, App.RosterHelpers.RosterType = enumRosterType.ROTATING_ROSTER, App.RosterHelpers.RotationWeek2, App.RosterHelpers.RosterType = enumRosterType.TEMPLATE, App.RosterHelpers.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, True, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, App.RosterHelpers.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames))
             End If
 
             ' The compact layout always prints portrait.
             Landscape = False
         Else
             If IsManagement Then
-                NewPrintData = ConvertRosterDataWithBreaksRosterData(modSession.Username, RosterDates2.DateTimeProvider.RosterDate, r, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, RosterDates2.DateTimeProvider.RosterType = enumRosterType.ROTATING_ROSTER, RosterDates2.DateTimeProvider.RotationWeek2, RosterDates2.DateTimeProvider.RosterType = enumRosterType.TEMPLATE, RosterDates2.DateTimeProvider.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, False, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, RosterDates2.DateTimeProvider.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames)
+                NewPrintData = ConvertRosterDataWithBreaksRosterData(modSession.Username, App.RosterHelpers.RosterDate, r, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, App.RosterHelpers.RosterType = enumRosterType.ROTATING_ROSTER, App.RosterHelpers.RotationWeek2, App.RosterHelpers.RosterType = enumRosterType.TEMPLATE, App.RosterHelpers.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, False, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, App.RosterHelpers.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames)
 
                 If _comodFiles.GarviDex.FortnightlyRoster Then
-                    NewPrintData.Append(ConvertRosterDataWithBreaksRosterData(modSession.Username, RosterDates2.DateTimeProvider.RosterDate.AddDays(7), r.GetWeek2, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, RosterDates2.DateTimeProvider.RosterType = enumRosterType.ROTATING_ROSTER, RosterDates2.DateTimeProvider.RotationWeek2, RosterDates2.DateTimeProvider.RosterType = enumRosterType.TEMPLATE, RosterDates2.DateTimeProvider.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, True, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, RosterDates2.DateTimeProvider.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames))
+                    NewPrintData.Append(ConvertRosterDataWithBreaksRosterData(modSession.Username, App.RosterHelpers.RosterDate.AddDays(7), r.GetWeek2, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, App.RosterHelpers.RosterType = enumRosterType.ROTATING_ROSTER, App.RosterHelpers.RotationWeek2, App.RosterHelpers.RosterType = enumRosterType.TEMPLATE, App.RosterHelpers.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, True, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, App.RosterHelpers.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames))
                 End If
 
                 ' The management layout always prints landscape. The standard layout below leaves
@@ -112,17 +112,17 @@ Partial Friend Class uctRosterAPIv2_0
             Else
                 ' ConvertRosterData takes no leading username argument, unlike the compact and
                 ' management converters, so the argument lists are not interchangeable.
-                NewPrintData = ConvertRosterData(RosterDates2.DateTimeProvider.RosterDate, r, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, RosterDates2.DateTimeProvider.RosterType = enumRosterType.ROTATING_ROSTER, RosterDates2.DateTimeProvider.RotationWeek2, RosterDates2.DateTimeProvider.RosterType = enumRosterType.TEMPLATE, RosterDates2.DateTimeProvider.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, False, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, RosterDates2.DateTimeProvider.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames)
+                NewPrintData = ConvertRosterData(App.RosterHelpers.RosterDate, r, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, App.RosterHelpers.RosterType = enumRosterType.ROTATING_ROSTER, App.RosterHelpers.RotationWeek2, App.RosterHelpers.RosterType = enumRosterType.TEMPLATE, App.RosterHelpers.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, False, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, App.RosterHelpers.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames)
 
                 If _comodFiles.GarviDex.FortnightlyRoster Then
-                    NewPrintData.Append(ConvertRosterData(RosterDates2.DateTimeProvider.RosterDate.AddDays(7), r.GetWeek2, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, RosterDates2.DateTimeProvider.RosterType = enumRosterType.ROTATING_ROSTER, RosterDates2.DateTimeProvider.RotationWeek2, RosterDates2.DateTimeProvider.RosterType = enumRosterType.TEMPLATE, RosterDates2.DateTimeProvider.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, True, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, RosterDates2.DateTimeProvider.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames))
+                    NewPrintData.Append(ConvertRosterData(App.RosterHelpers.RosterDate.AddDays(7), r.GetWeek2, DeptList, mbSendByDepartment, True, modSession.Username, _comodFiles.SiteSettings.InternetRosterUsername, _comodFiles.SiteSettings.InternetRosterPassword, _comodFiles.GlobalSettings.Roster.UseDailyNotes, _comodFiles.GlobalSettings.Roster.BreakPrint, _comodFiles.LocOpts.ShowSurnameLast, App.RosterHelpers.RosterType = enumRosterType.ROTATING_ROSTER, App.RosterHelpers.RotationWeek2, App.RosterHelpers.RosterType = enumRosterType.TEMPLATE, App.RosterHelpers.DepartmentFilter, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.PrintRosterByDay, _comodFiles.GlobalSettings.Roster.DayByDayDetailed, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, mbTwoPagesWide, True, _comodFiles.GlobalSettings.Roster.PrintDailyCount, _comodFiles.GlobalSettings.Roster.SepNotesByDept AndAlso _comodFiles.GarviDex.Departments.Count > 0, App.RosterHelpers.CurrentStaff, SelectedDepartments, DoNotPrintRosterNames))
                 End If
             End If
         End If
     End Sub
 
     Public Sub populateLeave() Implements RosterUi.RosterControls.RosterControl.populateLeave
-        Dim FirstDate As DateTime = RosterDates2.DateTimeProvider.RosterDate
+        Dim FirstDate As DateTime = App.RosterHelpers.RosterDate
         ' The end date is inclusive. Adding 13 days gives a 14-day fortnight, and adding 6 gives a
         ' 7-day week.
         Dim LastDate As DateTime = FirstDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
@@ -140,7 +140,7 @@ Partial Friend Class uctRosterAPIv2_0
         tmpLHandler = New clsLeaveHandler(mRoster, LeaveDatesForThisRoster)
         ' Leave is applied into mRoster before the rows are recounted and redrawn, because leave
         ' can change which rows the filter shows.
-        tmpLHandler.PopulateLeave(Me.ParentForm, RosterDates2.DateTimeProvider.RosterType, False)
+        tmpLHandler.PopulateLeave(Me.ParentForm, App.RosterHelpers.RosterType, False)
 
         ' The row count must be refreshed before RefreshMe so the redraw uses the new number of
         ' rows.
@@ -153,7 +153,7 @@ Partial Friend Class uctRosterAPIv2_0
         If mRoster Is Nothing Then Exit Sub
 
         If mbRosterByEmployee Then
-            If tbcRoster.SelectedTab Is Nothing AndAlso Not (DesignerHelpers.ExternalProvider.CaptureInProgress AndAlso NewLookDayStrip().NumOfDays > 0) Then
+            If tbcRoster.SelectedTab Is Nothing AndAlso Not (AppSettings.ControlHelpers.CaptureInProgress AndAlso NewLookDayStrip().NumOfDays > 0) Then
                 Exit Sub
             End If
             If tbcRoster.SelectedTab.Name = tabHours.Name Then
@@ -164,7 +164,7 @@ Partial Friend Class uctRosterAPIv2_0
             ' This is the employee whose days are shown when the roster is by employee.
             IxmezoCode = GetStaffCodeForRosterByEmployee()
 
-            Dim adjDate As DateTime = RosterDates2.DateTimeProvider.RosterDate.AddDays(miTopVisibleLine + ControlIndex)
+            Dim adjDate As DateTime = App.RosterHelpers.RosterDate.AddDays(miTopVisibleLine + ControlIndex)
 
             Dim Index As Integer = Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(mRoster.Days(adjDate), IxmezoCode)
             Dim sh As Roster.Shift = Nothing
@@ -185,7 +185,7 @@ Partial Friend Class uctRosterAPIv2_0
             ' index has no day to bind, so the strip is left as it is.
             If GetCurrentDayIndex() > IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6) Then Exit Sub
 
-            Dim adjDate As DateTime = RosterDates2.DateTimeProvider.RosterDate.AddDays(GetCurrentDayIndex)
+            Dim adjDate As DateTime = App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex)
 
             Dim z As Integer = 0
             For i As Integer = 0 To mRoster.Days(adjDate).Shifts.Count - 1

@@ -191,6 +191,37 @@ Partial Class uctRosterAPIv2_0
         InitializeComponent()
     End Sub
 
+    Friend Shared Function LookupByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetLoggedInUserIndex(ByVal access As Object) As Integer
+        Return Global.CompilerShims.RosterHelpers.GetLoggedInUserIndex(access)
+    End Function
+
+    Friend Shared Function GetChildCountLabel(ByVal target As Object) As Object
+        Return DirectCast(target, uctRosterAPIv2_0).lblChildCount
+    End Function
+
+    Friend Shared Function GetCostPerShiftCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, uctRosterAPIv2_0).chkCostPerShift
+    End Function
+
+    Friend Shared Function GetHoursTab(ByVal target As Object) As Object
+        Return DirectCast(target, uctRosterAPIv2_0).tabHours
+    End Function
+
+    Friend Shared Function GetRosterTabControl(ByVal target As Object) As Object
+        Return DirectCast(target, uctRosterAPIv2_0).tbcRoster
+    End Function
+
+    Friend Shared Function GetShowRatioCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, uctRosterAPIv2_0).chkShowRatio
+    End Function
+
+    Friend Shared Function IsStaffTerminated(ByVal entry As Object) As Boolean
+        Return Global.WelroDex.frmSMSSend.IsStaffTerminated(entry)
+    End Function
 End Class
 
 End Namespace

@@ -35,7 +35,7 @@ Partial Public Class uctSales
         iTotalCols = grdSales.Cols.Count - 1
 
         For iCol = 0 To iTotalCols
-            sHead.Cells.AddText(grdSales.Cols(iCol).Caption, enumTextAlignment.None, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
+            sHead.Cells.AddText(grdSales.Cols(iCol).Caption, enumTextAlignment.NotSet, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
         Next iCol
 
         sCol.HeadingRows.Add(sHead)
@@ -56,7 +56,7 @@ Partial Public Class uctSales
                     If grdSales.Rows(iRow).Item(iCol) IsNot Nothing AndAlso Not IsDBNull(grdSales.Rows(iRow).Item(iCol)) Then
                         sStr = grdSales.Rows(iRow).Item(iCol).ToString.Replace(SPACER, "")
                     End If
-                    oRow.Cells.AddText(sStr, enumTextAlignment.None, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
+                    oRow.Cells.AddText(sStr, enumTextAlignment.NotSet, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
                 Next iCol
 
                 sCol.Rows.Add(oRow)

@@ -4,6 +4,18 @@ Namespace WelroDex
 Partial Public Class uctSales
     Inherits System.Windows.Forms.UserControl
 
+    ' Row labels of the sales lines, the formats of their values and the name of the total column
+    ' that holds the projected wages (the fortnight's total on a fortnightly roster, else the week's).
+    Private Const gsTXT_SALES As String = "Sales"
+    Private Const gsTXT_TAKINGS As String = "Takings"
+    Private Const gsTAKINGS As String = "Takings"
+    Private Const gsDISPOSALS As String = "Disposals"
+    Private Const MONEY_FORMAT As String = "0.00"
+    Private Const gsCURRENCY_FORMAT As String = "$#,##0.00"
+    Private Const gsCURRENCY_SHORT_FORMAT As String = "$#,##0"
+    Private Const gsPRJLBL As String = "Total"
+    Private Const gsPROLBL As String = "Total"
+
     Private Function FormatCellValue(ByVal RowIndex As Integer, _
                                      ByVal FromValue As Object) As String
         Dim result As String

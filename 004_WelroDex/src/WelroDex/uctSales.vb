@@ -82,7 +82,7 @@ Partial Public Class uctSales
 
 #Region "Events"
 
-    Public Event Changed()
+    Public Event Changed As ChangedEventHandler
     Public WithEvents btnReloadSalesData As Button
 
     Private miWidth As Integer
@@ -224,7 +224,7 @@ Partial Public Class uctSales
 
 #Region "Event Definitions"
 
-    Public Event InfoLoaded()
+    Public Event InfoLoaded As InfoLoadedEventHandler
 
 #End Region
 
@@ -242,5 +242,60 @@ Partial Public Class uctSales
         Return -1
     End Function
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function CountStrings(ByVal a As Object) As Integer
+        Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.CountStrings(a)
+    End Function
+
+    Friend Shared Function FormatValue(ByVal value As Object, ByVal style As Object) As Object
+        Return Global.App.RosterHelpers.FormatValue(value, style)
+    End Function
+
+    Friend Shared Function GetBaseTimesheet(ByVal form As Object, ByVal UseRosterIfTimesheetDoesntExist As Boolean, ByVal node As Object, ByVal IsWeekly As Boolean, ByVal WeekStartDate As Date, ByVal group As Object, ByVal ReEnableControlsOnSuccess As Boolean, ByVal SwitchBack As Boolean) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.GetBaseTimesheet(form, UseRosterIfTimesheetDoesntExist, node, IsWeekly, WeekStartDate, group, ReEnableControlsOnSuccess, SwitchBack)
+    End Function
+
+    Friend Shared Function GetWeekdayName(ByVal a As Integer, ByVal b As Boolean, ByVal c As FirstDayOfWeek) As Object
+        Return Global.WelroDex.frmNewLookSettingsRoster.GetWeekdayName(a, b, c)
+    End Function
+
+    Friend Shared Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
+    End Function
+
+    Friend Shared Function GetBudgetWagesUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, uctSales).updTotalBudgetWages
+    End Function
+
+    Friend Shared Function GetCalcPanel(ByVal target As Object) As Object
+        Return DirectCast(target, uctSales).pnlCalc
+    End Function
+
+    Friend Shared Function GetCalcProgressBar(ByVal target As Object) As Object
+        Return DirectCast(target, uctSales).pbrCalc
+    End Function
+
+    Friend Shared Function GetDepartmentName(ByVal target As Object) As Object
+        Return DirectCast(target, clRosterSales).DepartmentName
+    End Function
+
+    Friend Shared Function GetReloadSalesButton(ByVal target As Object) As Object
+        Return DirectCast(target, uctSales).btnReloadSalesData
+    End Function
+
+    Friend Shared Function GetSpreadEvenlyButton(ByVal target As Object) As Object
+        Return DirectCast(target, uctSales).btnSpreadEvenlyAccross
+    End Function
+
+    Friend Shared Sub SetSpreadEvenlyButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctSales).btnSpreadEvenlyAccross = DirectCast(value, Button)
+    End Sub
+
+    Friend Shared Sub SetTotalBudgetWages(ByVal target As Object, ByVal value As Decimal)
+        DirectCast(target, uctSales).TotalBudgetWages = value
+    End Sub
 End Class
 End Namespace

@@ -21,8 +21,8 @@ Namespace WelroDex
          Dim activeColours As clsSkin2.ethemeColors = Helpers2.SkinModule.ReadActiveColors()
          Dim backColour As Color = skin2.CurrentTheme.FormBody.BackColor.Value
          Dim foreColour As Color = skin2.CurrentTheme.FormBody.ForeColor.Value
-         Dim templatePanel As New ucpnlGB
-         Dim rotatePanel As New ucpnlGB
+         Dim templatePanel As New ImageCardControl
+         Dim rotatePanel As New ImageCardControl
          Dim headerFont As Font = clsSkin2.MakeFont(16, FontStyle.Regular, FontStyle.Regular, "")
          ' Each panel gets its own colour range. Templates use the colour after the active one,
          ' rotating rosters the colour after Teal, and the rosters panel Teal itself.
@@ -75,7 +75,7 @@ Namespace WelroDex
          End If
 
          'Templates panel
-         Dim tplGroup As ucpnlGB = templatePanel
+         Dim tplGroup As ImageCardControl = templatePanel
          tplGroup.lblHeader.Font = headerFont
          tplGroup.Name = GetResourceString(1012022) & grpTemplate.Name
          tplGroup.rhsPanel.AutoScroll = True
@@ -160,7 +160,7 @@ Namespace WelroDex
          modRosterPublishing.DoCatchUp(Cloud.Session.modSession.Username, rosterDates, App.RosterHelpers.CurrentStaff)
 
          'Rotating rosters panel
-         Dim rotGroup As ucpnlGB = rotatePanel
+         Dim rotGroup As ImageCardControl = rotatePanel
          rotGroup.lblHeader.Font = headerFont
          rotGroup.lblHeader.AutoSize = False
          rotGroup.lblHeader.Dock = DockStyle.Fill
@@ -259,7 +259,7 @@ Namespace WelroDex
          ApplyPendingLayout(Me)
 
          'Rosters panel
-         Dim rosterPanel As New ucpnlGB
+         Dim rosterPanel As New ImageCardControl
          With rosterPanel
             .Name = GetResourceString(1012070)
             .lblHeader.Font = headerFont

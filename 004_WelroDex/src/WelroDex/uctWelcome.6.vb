@@ -50,7 +50,7 @@ Partial Friend Class uctWelcome
       End Select
     Next
 
-    If RosterDates2.DateTimeProvider.ShowInactive AndAlso Not modSession.DisableChangesToDataOnServer Then
+    If App.RosterHelpers.ShowInactive AndAlso Not modSession.DisableChangesToDataOnServer Then
       Me.BackColor = Color.Red
     ElseIf Not _comodFiles.LocOpts.Roster.DisableBGImage Then
       Me.BackgroundImage = CType(GetBackgroundPicture(Me), Control).BackgroundImage

@@ -7,7 +7,10 @@ Namespace WelroDex
 Partial Friend Class uctWelcome
     Inherits System.Windows.Forms.UserControl
 
+    ' Repeats SportalTimerCheck of uctWelcome.4.Designer.vb (line 5), the WithEvents copy that is built.
+#If False Then
     Private Property SportalTimerCheck As Timer
+#End If
 
     Private Function CreatePanelButton(Name As String, Text As String, Left As Integer, Top As Integer, Width As Integer, Height As Integer) As Button
 

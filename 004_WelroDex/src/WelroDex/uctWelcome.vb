@@ -93,5 +93,36 @@ Partial Class uctWelcome
         End Try
     End Sub
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function GetAllowAvailability(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowAvailability
+    End Function
+
+    Friend Shared Function GetLeaveBookingEnabled(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).LeaveBookingEnabled
+    End Function
+
+    Friend Shared Function GetRotateGroup(ByVal target As Object) As Object
+        Return DirectCast(target, uctWelcome).grpRotate
+    End Function
+
+    Friend Shared Function GetSportalTimerCheck(ByVal target As Object) As Object
+        Return DirectCast(target, uctWelcome).SportalTimerCheck
+    End Function
+
+    Friend Shared Function GetTemplateName(ByVal target As Object) As Object
+        Return DirectCast(target, ObsaTo.Core.TemplateListItem).TemplateName
+    End Function
+
+    Friend Shared Sub SetTimerEnabled(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Timer).Enabled = value
+    End Sub
+
+    Friend Shared Function GetRosterStartDate(ByVal target As Object) As Date
+        Return DirectCast(target, ObsaTo.Core.RosterListItem).StartDate
+    End Function
 End Class
 End Namespace

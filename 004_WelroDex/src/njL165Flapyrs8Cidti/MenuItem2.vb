@@ -6,6 +6,19 @@ Partial Friend Class MenuItem2
     Public MenuType As MenuKind
     Public MenuTag As String
     Public SubItems As List(Of MenuItem2)
+
+    ''' <summary>
+    ''' A heading is the entry that holds sub-items, so it shares the value of SubMenu.
+    ''' </summary>
+    Public Enum MenuKind
+        Item = 0
+        SubMenu = 1
+        Headings = SubMenu
+    End Enum
+
+    Public Sub New()
+    End Sub
+
     Public Sub New(ByVal id As String, ByVal text As String, ByVal kind As MenuKind, ByVal tag As String)
         MenuId = ""
         MenuText = ""

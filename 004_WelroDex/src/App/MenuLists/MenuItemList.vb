@@ -2,7 +2,7 @@ Namespace App.MenuLists
 <Serializable()> _
 Class MenuItemList
     Inherits List(Of njL165Flapyrs8Cidti.MenuItem2)
-    Public Function Add(ByVal MenuID As String, ByVal Menutext As String, ByVal MenuType As njL165Flapyrs8Cidti.MenuItem2.MenuKind, ByVal SubItems As List(Of njL165Flapyrs8Cidti.MenuItem2)) As Integer
+    Public Overloads Function Add(ByVal MenuID As String, ByVal Menutext As String, ByVal MenuType As njL165Flapyrs8Cidti.MenuItem2.MenuKind, ByVal SubItems As List(Of njL165Flapyrs8Cidti.MenuItem2)) As Integer
         Dim Menu As njL165Flapyrs8Cidti.MenuItem2
         Menu = New njL165Flapyrs8Cidti.MenuItem2
         Menu.MenuId = MenuID

@@ -474,5 +474,29 @@ Partial Class DayGroupForm
     Friend Shared Sub SetButtonVeryRound(target As Object, value As Boolean)
         DirectCast(target, WelroDex.NewButton).VeryRound = value
     End Sub
+
+    Friend Shared Function GetIsSystemEngineer(ByVal target As Object) As Boolean
+        Return DirectCast(target, WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function GetRestrictDepartments2(ByVal target As Object) As Boolean
+        Return DirectCast(target, WelroDex.clAccess).RestrictDepartments
+    End Function
+
+    Friend Shared Sub SetDay12Control(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, DayGroupForm).chkDay_12 = DirectCast(value, CheckBox)
+    End Sub
+
+    Friend Shared Sub SetDay13Control(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, DayGroupForm).chkDay_13 = DirectCast(value, CheckBox)
+    End Sub
+
+    Friend Shared Sub SetDay5Control(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, DayGroupForm).chkDay_5 = DirectCast(value, CheckBox)
+    End Sub
+
+    Friend Shared Sub SetSelectAllButton2(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, DayGroupForm).nlbtnSelectAll = DirectCast(value, WelroDex.NewButton)
+    End Sub
 End Class
 End Namespace

@@ -41,7 +41,7 @@ Partial Friend Class PrintOptionsForm
 
         Dim col1 As clSubmitted.clColumn
 
-        Groups.GroupsWithStartDateAttended(WeekEndingDate)
+        Groups.GetPayGroupAt(WeekEndingDate)
 
         ' The period end is 13 days after the start for a fortnightly sheet and 6 otherwise, so
         ' the range covers 14 or 7 days inclusive.

@@ -84,7 +84,7 @@ Partial Friend Class AvailabilityForm
             ' Every tab starts with the "not at all" availability icon.
             tb.Image = GetAvailabilityIcon(modEnums.enmAvailTypes.NOT_AT_ALL)
 
-            tb.Text = GetWeekdayNameFromIndex(i, False)
+            tb.Text = GetWeekdayNameFromGarviDexDayIndex(i, False)
             tb.Name = sNumericHdr & tb.Text
             ' The tab index is kept in Tag and used as the key in _pageTabsById.
             tb.Tag = i

@@ -26,7 +26,7 @@ Namespace Availability.Dialogs
             _tbDays.SelectedIndex = 1
             ' Inclusive day count. For example, a start of the 1st and an end of the 3rd gives 3.
             dayCount = CInt(DateDiff(DateInterval.Day, dteStart.Value.Date, dteEnd.Value.Date) + 1)
-            GetWeekdayNameFromIndex(0, False)
+            GetWeekdayNameFromGarviDexDayIndex(0, False)
 
             If rdShowRosterOrder.Checked Then
                 ' Pages are ordered by their Tag as an Integer. A Tag that does not convert

@@ -21,13 +21,13 @@ Partial Friend Class AvailabilityForm
         Next
 
         ' Two-week cycles check all tabs; one-week cycles check only indexes 0 to 6.
-        For dayIndex = 0 To If(radFourWeeks.Checked, _tbDays.TabCount - 1, 6)
+        For dayIndex = 0 To If(rdFortnight.Checked, _tbDays.TabCount - 1, 6)
             With CType(GetEntryDay(_currentEntry, dayIndex), clAvailability.clDay)
                 If (.AvailabilityType = enmAvailTypes.BETWEEN OrElse .AvailabilityType = enmAvailTypes.OUTSIDE) Then
                     ' A start after the end for BETWEEN or OUTSIDE stops the save and leaves the
                     ' dialog open.
                     If .Span.StartTime > .Span.EndTime Then
-                        ShowMessage(Me, StringTable.StringTable.GetMessageText(678216) & GetWeekdayNameFromIndex(dayIndex, False) & DecodeString(678296), DecodeString(676450))
+                        ShowMessage(Me, StringTable.StringTable.GetMessageText(678216) & GetWeekdayNameFromGarviDexDayIndex(dayIndex, False) & DecodeString(678296), DecodeString(676450))
                         Exit Sub
                     End If
                 End If
@@ -41,7 +41,7 @@ Partial Friend Class AvailabilityForm
             .StaffCode = CStr(GetStaffCombo(Me).SelectedKey)
             .StartDate = dteStart.Value.Date
             .EndDate = dteEnd.Value.Date
-            .FortnightlyCycle = (radFourWeeks.Checked)
+            .FortnightlyCycle = (rdFortnight.Checked)
             ' -1 marks an unset starting weekday, which then takes the default.
             If (.StartingWeekDayIndex = -1) Then .StartingWeekDayIndex = _comodFiles.GarviDex.StartingWeekDayIndex
 
@@ -120,7 +120,7 @@ Partial Friend Class AvailabilityForm
             SetBusy(False)
             ' For example, a start on the 1st gives an end on the 14th for two weeks, or on the
             ' 7th for one week.
-            dteEnd.Value = dteStart.Value.AddDays(If(radFourWeeks.Checked, 13, 6))
+            dteEnd.Value = dteStart.Value.AddDays(If(rdFortnight.Checked, 13, 6))
             SetBusy(True)
             If IsBusy() Then LoadCycle()
             ' The shared editor panel moves to whichever tab is selected after the reload.

@@ -34,7 +34,7 @@ Partial Friend Class AvailabilityForm
         ElseIf _radOnly.Checked Then
             ' Combo indexes 0 to 3 must match the order used in ShowAvailability. Any other index
             ' leaves the type unchanged but still overwrites Span.
-            Select Case _cbAvailType.SelectedIndex
+            Select Case cboType.SelectedIndex
                 Case 0
                     d.AvailabilityType = enmAvailTypes.BEFORE
                 Case 1
@@ -66,22 +66,22 @@ Partial Friend Class AvailabilityForm
                 _radOnly.Checked = True
                 tmeStartTime.Value = d.Span.StartTime.ToDate(Now, False)
                 tmeEndTime.Value = d.Span.EndTime.ToDate(Now, False)
-                _cbAvailType.SelectedIndex = 0
+                cboType.SelectedIndex = 0
             Case enmAvailTypes.AFTER
                 _radOnly.Checked = True
                 tmeStartTime.Value = d.Span.StartTime.ToDate(Now, False)
                 tmeEndTime.Value = d.Span.EndTime.ToDate(Now, False)
-                _cbAvailType.SelectedIndex = 1
+                cboType.SelectedIndex = 1
             Case enmAvailTypes.BETWEEN
                 _radOnly.Checked = True
                 tmeStartTime.Value = d.Span.StartTime.ToDate(Now, False)
                 tmeEndTime.Value = d.Span.EndTime.ToDate(Now, False)
-                _cbAvailType.SelectedIndex = 2
+                cboType.SelectedIndex = 2
             Case enmAvailTypes.OUTSIDE
                 _radOnly.Checked = True
                 tmeStartTime.Value = d.Span.StartTime.ToDate(Now, False)
                 tmeEndTime.Value = d.Span.EndTime.ToDate(Now, False)
-                _cbAvailType.SelectedIndex = 3
+                cboType.SelectedIndex = 3
         End Select
         d = Nothing
         CType(tb, C1.Win.C1Command.C1DockingTabPage).ResumeLayout()
@@ -93,7 +93,7 @@ Partial Friend Class AvailabilityForm
     ''' </summary>
     Public Sub SetEnabledState(ByVal Enable As Boolean)
         Me.btnOK.Enabled = Not Enable
-        Me.pnlTop.Enabled = Not Enable
+        Me.TopPanel2.Enabled = Not Enable
     End Sub
 
     Private Sub RebuildDayColumns(sender As Object, e As EventArgs)
@@ -101,7 +101,7 @@ Partial Friend Class AvailabilityForm
         ' Saves the current tab first so the copy grid reflects unsaved edits.
         LoadAvailability(_tbDays.SelectedTab)
         Dim DayNum As Integer = CInt(_tbDays.SelectedTab.Tag)
-        spltEdit.Panel2Collapsed = False
+        pnlSharedEditCtls.Panel2Collapsed = False
         ' Detached so that setting Checked does not run FillCopyGrid.
         RemoveHandler chkSelectAll.CheckedChanged, AddressOf Me.FillCopyGrid
         chkSelectAll.Checked = True
@@ -112,7 +112,7 @@ Partial Friend Class AvailabilityForm
             Current = 1
         End If
 
-        Dim ig As C1.Win.C1FlexGrid.C1FlexGrid = _fg
+        Dim ig As C1.Win.C1FlexGrid.C1FlexGrid = grdCopyToDays
         ig.Styles.EmptyArea.BackColor = Color.Transparent
         ' Shrinking to 1x1 clears old cells. The grid then has a header plus 7 day rows, and one
         ' pass of four columns.

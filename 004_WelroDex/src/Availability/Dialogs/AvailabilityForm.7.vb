@@ -31,7 +31,7 @@ Partial Friend Class AvailabilityForm
         intDay = CInt(_tbDays.SelectedTab.Tag)
         ' Days without a Span are left alone, so the time pickers never create one.
         If _currentEntry(intDay).Span Is Nothing Then Exit Sub
-        _currentEntry(intDay).Span.StartTime = New clTime(dtpStartTime.Value.Hour, dtpStartTime.Value.Minute)
+        _currentEntry(intDay).Span.StartTime = New clTime(tmeStartTime.Value.Hour, tmeStartTime.Value.Minute)
     End Sub
 
     Private Sub OnEndTimeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -124,7 +124,7 @@ Partial Friend Class AvailabilityForm
         Else
             ' A fortnight spans 14 days inclusive, so the end is start plus 13, for example day 1
             ' to day 14.
-            dteEndHint.Value = dteStart.Value.AddDays(13)
+            dteEnd.Value = dteStart.Value.AddDays(13)
             IsStartDateLocked = False
             _currentEntry.FortnightlyCycle = True
         End If
@@ -144,16 +144,16 @@ Partial Friend Class AvailabilityForm
 
     Private Sub OnLayoutChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        SplitContainer3.Panel2Collapsed = True
+        pnlSharedEditCtls.Panel2Collapsed = True
         SetEnabledState(False)
 
     End Sub
 
     Private Sub InitializeLayout(ByVal sender As Object, ByVal e As System.EventArgs)
         With Me
-            .SplitContainer3.Dock = DockStyle.Fill
-            .SplitContainer3.Panel2Collapsed = True
-            AddHandler .rdCycleloop.CheckedChanged, AddressOf HandleRefreshClick
+            .pnlSharedEditCtls.Dock = DockStyle.Fill
+            .pnlSharedEditCtls.Panel2Collapsed = True
+            AddHandler .rdFortnight.CheckedChanged, AddressOf HandleRefreshClick
             AddHandler .rdWeekly.CheckedChanged, AddressOf HandleRefreshClick
 
         End With

@@ -23,7 +23,7 @@ Partial Friend Class AvailabilityForm
           If iDay <> iSourceDay Then
             ' Each target day gets the result of its own Clone call, not the source day object
             ' itself.
-            _currentEntry.SetDay(iDay, WelroDex._comodMain.Clone(Of WelroDex.clAvailability.clDay)(_currentEntry.ClDay(CInt(iSourceDay))))
+            _currentEntry(iDay) = WelroDex._comodMain.Clone(Of WelroDex.clAvailability.clDay)(_currentEntry(CInt(iSourceDay)))
           End If
         End If
         ' Second-week ticks are ignored unless the fortnight option is checked, so leftover ticks
@@ -31,7 +31,7 @@ Partial Friend Class AvailabilityForm
         If CBool(grid.Item(iRow, StringTable.StringTable.GetMessageText(678508))) AndAlso rdFortnight.Checked Then
           Dim iDay2 As Integer = CInt(grid.GetUserData(iRow, StringTable.StringTable.GetMessageText(678508)))
           If iDay2 <> iSourceDay Then
-            _currentEntry.SetDay(iDay2, WelroDex._comodMain.Clone(Of WelroDex.clAvailability.clDay)(_currentEntry.ClDay(CInt(iSourceDay))))
+            _currentEntry(iDay2) = WelroDex._comodMain.Clone(Of WelroDex.clAvailability.clDay)(_currentEntry(CInt(iSourceDay)))
           End If
         End If
       Next

@@ -479,5 +479,43 @@ Namespace Availability.Dialogs
             ''' </summary>
             Sub ExtUpdateAvailability(entry As WelroDex.clAvailability.Entry, Optional argument As Object = Nothing)
         End Interface
+
+        ''' <summary>
+        ''' The leave and availability screens carry this mark; it asks for no members.
+        ''' </summary>
+        Public Interface ILeaveView
+        End Interface
+
+        Friend Shared Function DecodeString(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
+
+        Friend Shared Function GetButtonsPanel(ByVal target As Object) As Object
+            Return DirectCast(target, AvailabilityForm).pnlButtons
+        End Function
+
+        Friend Shared Function GetEndTimePicker(ByVal target As Object) As Object
+            Return DirectCast(target, AvailabilityForm).tmeEndTime
+        End Function
+
+        Friend Shared Function GetNotAtAllRadio(ByVal target As Object) As Object
+            Return DirectCast(target, AvailabilityForm)._radNotAtAll
+        End Function
+
+        Friend Shared Function GetStaffCombo(ByVal target As Object) As Object
+            Return DirectCast(target, AvailabilityForm).cboStaff
+        End Function
+
+        Friend Shared Function GetStaffGroup(ByVal target As Object) As Object
+            Return DirectCast(target, AvailabilityForm).grpStaff
+        End Function
+
+        Friend Shared Sub SetGroupBoxText(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, GroupBox).Text = DirectCast(value, String)
+        End Sub
+
+        Friend Shared Function GetWeekdayNameFromGarviDexDayIndex(ByVal DayIndex As Integer, ByVal Abbreviate As Boolean) As String
+            Return Global.WelroDex._comodMain.GetWeekdayNameFromGarviDexDayIndex(DayIndex, Abbreviate)
+        End Function
     End Class
 End Namespace

@@ -22,11 +22,8 @@ Partial Friend Class AvailabilityForm
     'Required by the Windows Form Designer
     Private _components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' Shadows hides Form.CancelButton, so within this class CancelButton means the button itself.
-    ''' The form's Esc-key setting can then be reached only through MyBase.CancelButton.
-    ''' </summary>
-    Friend Shadows WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+#If False Then ' repeats the designer fields in AvailabilityForm.2.vb (TopPanel2, rdFortnight, rdWeekly, pnlButtons, ... Label5)
     Friend WithEvents TopPanel As System.Windows.Forms.Panel
     Friend WithEvents FortnightRadio As System.Windows.Forms.RadioButton
     Friend WithEvents WeeklyRadio As System.Windows.Forms.RadioButton
@@ -48,6 +45,7 @@ Partial Friend Class AvailabilityForm
     Friend WithEvents ShowDateOrderRadio As System.Windows.Forms.RadioButton
     Friend WithEvents OrderGroupBox As System.Windows.Forms.GroupBox
     Friend WithEvents OrderLabel As System.Windows.Forms.Label
+#End If
 
     Private _availabilityUpdater As AvailabilityUpdater
     Private _rosterData As DaySelection.DaySelectionForm

@@ -905,9 +905,9 @@ Partial Module ReckonApiBridge
 
             If SendPayrollRequest(owner, _comodFiles.GarviDex.PayrollFormat, BuildHeaderValue(MessagePart.User, StringTable.StringTable.GetMessageText(166844)), responseText, errorText) Then
 
-                Dim session As clDB_Reckon_Hosted.QbxmlSession
+                Dim session As clDB_Reckon_Hosted.QBXML
 
-                session = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QbxmlSession)(responseText)
+                session = GenericXmlSerializer.DeserializeObject(Of clDB_Reckon_Hosted.QBXML)(responseText)
 
                 If session.QBXMLMsgsRs.ItemServiceQueryRs IsNot Nothing AndAlso _
                     session.QBXMLMsgsRs.ItemServiceQueryRs.ItemServiceRet IsNot Nothing Then
@@ -937,7 +937,7 @@ Partial Module ReckonApiBridge
     ''' left out. Example: three vendors of company X, named "A", blank and blank, give X/A and X
     ''' with no contact, and the third is dropped.
     ''' </summary>
-    Public Function BuildVendorSummaries(ByVal session As clDB_Reckon_Hosted.QbxmlSession) As List(Of VendorSummary)
+    Public Function BuildVendorSummaries(ByVal session As clDB_Reckon_Hosted.QBXML) As List(Of VendorSummary)
         Dim summaries As List(Of VendorSummary)
         summaries = New List(Of VendorSummary)
 

@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports WelroDex
 
-Namespace Roster.Comparison
+Namespace RosterComparisons
     Module RosterComparison
 
         'True if the roster's start date is among the finalised rosters

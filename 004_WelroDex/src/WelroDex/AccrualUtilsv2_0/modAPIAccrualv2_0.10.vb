@@ -290,7 +290,7 @@ Partial Public Module modAPIAccrualv2_0
     End Function
 
     Friend Function CheckPayGroup(ByVal a As Object) As Boolean
-        Return Global.Roster.Comparison.RosterComparison.HasGroupAccruals(CType(a, ObsaTo.Core.PayGroup))
+        Return Global.RosterComparisons.RosterComparison.HasGroupAccruals(CType(a, ObsaTo.Core.PayGroup))
     End Function
 
     Friend Function CompareDates(ByVal a As Date, ByVal b As Date) As Integer

@@ -231,5 +231,20 @@ Partial Public Module modAPIAccrualv2_0
 #End Region
 
 
+    Friend Function FindGroupIndex(ByVal a As Object, ByVal b As Object) As Integer
+        Return Global.RosterPrinting2.RosterPrintHelper.FindGroupIndex(a, b)
+    End Function
+
+    Friend Function ParseLong(ByVal text As Object) As Long
+        Return Global.WelroDex.frmSMSSend.ParseLong(text)
+    End Function
+
+    Friend Function GetStaffCode(ByVal target As Object) As Object
+        Return DirectCast(target, StaffListItemWithState).OldStaffCode
+    End Function
+
+    Friend Function GetListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, APIUnorderedUniqueList(Of String)).Count
+    End Function
 End Module
 End Namespace

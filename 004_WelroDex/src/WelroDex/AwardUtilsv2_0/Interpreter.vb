@@ -432,6 +432,29 @@ Partial Public Module modAPIAwardv2_0
         End Sub
 
 
+        Friend Shared Function ConvertPayLevelsForPrinting(ByVal payDetails As Object) As Object
+            Return Global.App.RosterHelpers.ConvertPayLevelsForPrinting(payDetails)
+        End Function
+
+        Friend Shared Function ConvertPubHolsForPrinting(ByVal pubHols As Object) As Object
+            Return Global.App.RosterHelpers.ConvertPubHolsForPrinting(pubHols)
+        End Function
+
+        Friend Shared Function ConvertQualificationsForPrinting(ByVal payDetails As Object) As Object
+            Return Global.App.RosterHelpers.ConvertQualificationsForPrinting(payDetails)
+        End Function
+
+        Friend Shared Function IndexOfAllowance(ByVal a As Object, ByVal b As Object) As Integer
+            Return Global.WelroDex.RosterStripAPIv1_0.IndexOfAllowance(a, b)
+        End Function
+
+        Friend Shared Function GetEndDate(ByVal target As Object) As Date
+            Return DirectCast(target, Timesheet).EndDate
+        End Function
+
+        Friend Shared Function GetStaffCode(ByVal target As Object) As Object
+            Return DirectCast(target, StaffListItem).OldStaffCode
+        End Function
     End Class
 
 End Module

@@ -34,13 +34,13 @@ Module _comodHR3
     ''' Public entry point that always checks the token first and sends no headers beyond X-AUTH and
     ''' the JSON content type.
     ''' </summary>
-    Public Function CreateWebRequest(ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal CommandString As String, ByVal Method As String, ByRef outInfo As String, ByVal isPostOrPut As Boolean, ByVal PostData As Object, ByRef outError As String) As Boolean
+    Public Function CreateWebRequest(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal CommandString As String, ByVal Method As String, ByRef outInfo As String, ByVal isPostOrPut As Boolean, ByVal PostData As Object, ByRef outError As String) As Boolean
 
         Return ExecuteWebRequest(False, Mappings, UseIP, IPAddress, CommandString, Method, "", outInfo, isPostOrPut, PostData, outError)
 
     End Function
 
-    Private Function ExecuteWebRequest(ByVal SkipAuthentication As Boolean, ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal CommandString As String, ByVal Method As String, ByVal Headers As String, ByRef outInfo As Object, ByVal isPostOrPut As Boolean, ByVal PostData As String, ByRef outError As String) As Boolean
+    Private Function ExecuteWebRequest(ByVal SkipAuthentication As Boolean, ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal CommandString As String, ByVal Method As String, ByVal Headers As String, ByRef outInfo As Object, ByVal isPostOrPut As Boolean, ByVal PostData As String, ByRef outError As String) As Boolean
 
         Dim strEx As String
         Dim RequestURL As String
@@ -187,7 +187,7 @@ Module _comodHR3
 
     End Function
 
-    Public Function AuthenticateWithHR3(ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByRef OutError As String) As Boolean
+    Public Function AuthenticateWithHR3(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByRef OutError As String) As Boolean
 
         ' Opening the debug form here means every login by a system engineer shows the request
         ' log.
@@ -265,7 +265,7 @@ Module _comodHR3
     ''' outEmployees is appended to, not replaced, so the caller must pass an existing list, and
     ''' results follow any entries it already holds.
     ''' </summary>
-    Public Function GetEmployees(ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByRef outEmployees As List(Of Employees), ByVal PopulateStandardPays As Boolean, ByRef outError As String) As Boolean
+    Public Function GetEmployees(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByRef outEmployees As List(Of Employees), ByVal PopulateStandardPays As Boolean, ByRef outError As String) As Boolean
 
         Dim outInfo As String = ""
         Dim outInfoDetails As String
@@ -326,7 +326,7 @@ Module _comodHR3
     End Function
 
 
-    Public Function OnboardEmployee(ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal OnboardInfo As String, ByRef outError As String) As Boolean
+    Public Function OnboardEmployee(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal OnboardInfo As String, ByRef outError As String) As Boolean
 
         Dim outInfo As String = ""
 
@@ -343,7 +343,7 @@ Module _comodHR3
     End Function
 
 
-    Public Function GetPayItems(ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByRef outPayCats As List(Of WelroDex.Xero.modXero.clsPayCat), ByRef outError As String) As Boolean
+    Public Function GetPayItems(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByRef outPayCats As List(Of WelroDex.Xero.modXero.clsPayCat), ByRef outError As String) As Boolean
 
         Dim outInfo As String = ""
 
@@ -385,7 +385,7 @@ Module _comodHR3
 
     End Function
 
-    Public Function CreatePayRun(ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal PayRunData As String, ByRef outError As String) As Boolean
+    Public Function CreatePayRun(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal PayRunData As String, ByRef outError As String) As Boolean
 
         Dim outInfo As String = ""
 
@@ -397,7 +397,7 @@ Module _comodHR3
         Return True
     End Function
 
-    Public Function GetPayRun(ByVal Mappings As clGlobalSettings.clMYOB, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal PayRunData As String, ByRef outError As String) As Boolean
+    Public Function GetPayRun(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal PayRunData As String, ByRef outError As String) As Boolean
 
         Dim outInfo As String = ""
 

@@ -217,5 +217,8 @@ Namespace WelroDex.MYOB
             Return bSuccess
         End Function
 
+        Friend Function GetStringLength(ByVal target As Object) As Integer
+            Return DirectCast(target, String).Length
+        End Function
     End Module
 End Namespace

@@ -193,6 +193,169 @@ Namespace WelroDex.MessageBox
 
                 Private WithEvents BringToFrontTimer As System.Windows.Forms.Timer
 
+                Friend Shared Function GetText(ByVal id As Integer) As Object
+                    Return Global.StringTable.StringTable.GetMessageText(id)
+                End Function
+
+                Friend Shared Sub AddChildControl(ByVal collection As Object, ByVal child As Object)
+                    Global.WelroDex.frmMultiSiteTimeSheets.AddChildControl(collection, child)
+                End Sub
+
+                Friend Shared Sub BeginInitControl(ByVal target As Object)
+                    Global.WelroDex.frmNewLookImportAccruals.BeginInitControl(target)
+                End Sub
+
+                Friend Shared Sub BringControlToFront(ByVal control As Object)
+                    Global.Availability.Dialogs.AvailabilityForm.BringControlToFront(control)
+                End Sub
+
+                Friend Shared Function GetControlControls(ByVal target As Object) As Object
+                    Return Global.App.RosterSelection.DayGroupForm.GetControlControls(target)
+                End Function
+
+                Friend Shared Function GetTransparentColor() As Color
+                    Return Global.WelroDex.frmLorvoNoConfig.GetTransparentColor()
+                End Function
+
+                Friend Shared Function GetWhiteColor() As Color
+                    Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
+                End Function
+
+                Friend Shared Sub PerformControlLayout(ByVal target As Object)
+                    Global.WelroDex.frmSMSSend.PerformControlLayout(target)
+                End Sub
+
+                Friend Shared Sub ResumeControlLayout(ByVal target As Object, ByVal performLayout As Boolean)
+                    Global.WelroDex.frmMultiSiteTimeSheets.ResumeControlLayout(target, performLayout)
+                End Sub
+
+                Friend Shared Sub SetButtonBackColor(ByVal target As Object, ByVal value As Color)
+                    Global.App.RosterSelection.DayGroupForm.SetButtonBackColor(target, value)
+                End Sub
+
+                Friend Shared Sub SetButtonFlatStyle(ByVal target As Object, ByVal value As FlatStyle)
+                    Global.App.RosterSelection.DayGroupForm.SetButtonFlatStyle(target, value)
+                End Sub
+
+                Friend Shared Sub SetButtonHighlight(ByVal a As Object, ByVal value As Boolean)
+                    Global.WelroDex.frmNewLookSettingsLeave.SetButtonHighlight(a, value)
+                End Sub
+
+                Friend Shared Sub SetButtonInactiveTextColour(ByVal a As Object, ByVal value As Color)
+                    Global.WelroDex.frmNewLookSettingsLeave.SetButtonInactiveTextColour(a, value)
+                End Sub
+
+                Friend Shared Sub SetButtonInvertBorder(ByVal target As Object, ByVal value As Boolean)
+                    Global.App.RosterSelection.DayGroupForm.SetButtonInvertBorder(target, value)
+                End Sub
+
+                Friend Shared Sub SetButtonStyle(ByVal target As Object, ByVal value As NewButton.NewButtonStyle)
+                    Global.WelroDex.frmNewLookImportDepartmentsAndRoles.SetButtonStyle(target, value)
+                End Sub
+
+                Friend Shared Sub SetButtonVeryRound(ByVal target As Object, ByVal value As Boolean)
+                    Global.App.RosterSelection.DayGroupForm.SetButtonVeryRound(target, value)
+                End Sub
+
+                Friend Shared Sub SetControlAnchor(ByVal control As Object, ByVal anchor As AnchorStyles)
+                    Global.WelroDex.Xero.modXero.SetControlAnchor(control, anchor)
+                End Sub
+
+                Friend Shared Sub SetControlDoubleBuffered(ByVal target As Object, ByVal value As Boolean)
+                    Global.WelroDex.frmMultiSiteTimeSheets.SetControlDoubleBuffered(target, value)
+                End Sub
+
+                Friend Shared Sub SetControlFont(ByVal target As Object, ByVal value As Object)
+                    Global.App.RosterSelection.DayGroupForm.SetControlFont(target, value)
+                End Sub
+
+                Friend Shared Sub SetControlLocation(ByVal target As Object, ByVal value As Point)
+                    Global.App.RosterSelection.DayGroupForm.SetControlLocation(target, value)
+                End Sub
+
+                Friend Shared Sub SetControlMargin(ByVal target As Object, ByVal value As Padding)
+                    Global.App.RosterSelection.DayGroupForm.SetControlMargin(target, value)
+                End Sub
+
+                Friend Shared Sub SetControlName(ByVal control As Object, ByVal value As Object)
+                    Global.WelroDex.frmImportAccruals.SetControlName(control, value)
+                End Sub
+
+                Friend Shared Sub SetControlSize(ByVal target As Object, ByVal value As Drawing.Size)
+                    Global.App.RosterSelection.DayGroupForm.SetControlSize(target, value)
+                End Sub
+
+                Friend Shared Sub SetControlTabIndex(ByVal target As Object, ByVal value As Integer)
+                    Global.App.RosterSelection.DayGroupForm.SetControlTabIndex(target, value)
+                End Sub
+
+                Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
+                    Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
+                End Sub
+
+                Friend Shared Sub SetFormText(ByVal target As Object, ByVal value As Object)
+                    Global.WelroDex.frmMultiSiteTimeSheets.SetFormText(target, value)
+                End Sub
+
+                Friend Shared Sub SetTextBoxBorderStyle(ByVal target As Object, ByVal value As BorderStyle)
+                    Global.WelroDex.frmLorvoNoConfig.SetTextBoxBorderStyle(target, value)
+                End Sub
+
+                Friend Shared Sub SetTitleBarHighlightColor(ByVal target As Object, ByVal value As Color)
+                    Global.App.RosterSelection.DayGroupForm.SetTitleBarHighlightColor(target, value)
+                End Sub
+
+                Friend Shared Sub SetTitleBarIconVisible(ByVal target As Object, ByVal value As NewTitleBar.ICON_VISIBLE)
+                    Global.App.RosterSelection.DayGroupForm.SetTitleBarIconVisible(target, value)
+                End Sub
+
+                Friend Shared Function GetControlDataBindings(ByVal target As Object) As Object
+                    Return DirectCast(target, Control).DataBindings
+                End Function
+
+                Friend Shared Function GetFormDataBindings(ByVal target As Object) As Object
+                    Return DirectCast(target, Control).DataBindings
+                End Function
+
+                Friend Shared Sub SetButtonCursor(ByVal target As Object, ByVal value As Object)
+                    DirectCast(target, NewButton).Cursor = DirectCast(value, Cursor)
+                End Sub
+
+                Friend Shared Sub SetButtonDialogResult(ByVal target As Object, ByVal value As DialogResult)
+                    DirectCast(target, Button).DialogResult = value
+                End Sub
+
+                Friend Shared Sub SetButtonVisualStyleBackColor(ByVal target As Object, ByVal value As Boolean)
+                    DirectCast(target, ButtonBase).UseVisualStyleBackColor = value
+                End Sub
+
+                Friend Shared Sub SetFormBackColor(ByVal target As Object, ByVal value As Color)
+                    DirectCast(target, Form).BackColor = value
+                End Sub
+
+                Friend Shared Sub SetFormMinimizeBox(ByVal target As Object, ByVal value As Boolean)
+                    DirectCast(target, Form).MinimizeBox = value
+                End Sub
+
+                Friend Shared Sub SetFormMinimumSize(ByVal target As Object, ByVal value As Drawing.Size)
+                    DirectCast(target, Form).MinimumSize = value
+                End Sub
+
+                Friend Shared Sub SetFormName(ByVal target As Object, ByVal value As Object)
+                    DirectCast(target, Control).Name = DirectCast(value, String)
+                End Sub
+
+                Friend Shared Sub SetPictureBoxTabStop(ByVal target As Object, ByVal value As Boolean)
+                    DirectCast(target, PictureBox).TabStop = value
+                End Sub
+
+                Friend Shared Sub SetRichTextForeColor(ByVal target As Object, ByVal value As Color)
+                    DirectCast(target, RichTextBox).ForeColor = value
+                End Sub
+
+                Friend Shared Sub SetRichTextText(ByVal target As Object, ByVal value As Object)
+                    DirectCast(target, RichTextBox).Text = DirectCast(value, String)
+                End Sub
             End Class
         End Class
     End Module

@@ -235,6 +235,18 @@ Namespace WelroDex.MessageBox
                     End If
                     Return result
                 End Function
+
+                Friend Shared Function GetString(ByVal id As Integer) As Object
+                    Return Global.StringTable.StringTable.GetMessageText(id)
+                End Function
+
+                Friend Shared Sub SetCaptionText(ByVal target As Object, ByVal value As Object)
+                    DirectCast(target, ConfirmDialog).CaptionText = DirectCast(value, String)
+                End Sub
+
+                Friend Shared Sub SetMessageText(ByVal target As Object, ByVal value As Object)
+                    DirectCast(target, ConfirmDialog).MessageText = DirectCast(value, String)
+                End Sub
             End Class
 
         End Class

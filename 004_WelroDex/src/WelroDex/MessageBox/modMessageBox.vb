@@ -76,6 +76,9 @@ Namespace WelroDex.MessageBox
                 Return MessageBoxForm.Show(Nothing, text, caption, buttons, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
             End Function
 
+            Friend Shared Function GetResource(ByVal id As Integer) As Object
+                Return Global.StringTable.StringTable.GetMessageText(id)
+            End Function
         End Class
 
         ''' <summary>

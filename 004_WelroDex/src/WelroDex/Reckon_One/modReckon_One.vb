@@ -261,5 +261,8 @@ Namespace WelroDex.Reckon_One
 
         End Function
 
+        Friend Function GetStringResource(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
     End Module
 End Namespace

@@ -203,6 +203,33 @@ Namespace WelroDex.RosterUtilsv2_0
             Next
         End Sub
 
+        Friend Function CompareDates(ByVal first As Date, ByVal second As Date) As Integer
+            Return Global.Availability.Dialogs.AvailabilityForm.CompareDates(first, second)
+        End Function
+
+        Friend Function GetDayListCount(ByVal target As Object) As Integer
+            Return Global.WelroDex.frmSMSSend.GetDayListCount(target)
+        End Function
+
+        Friend Function GetShiftCount(ByVal target As Object) As Integer
+            Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Shift)).Count
+        End Function
+
+        Friend Sub SetDepartment(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, Roster2.RosterRecord).Department = DirectCast(value, Object)
+        End Sub
+
+        Friend Sub SetRosterDate(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, Roster2.RosterRecord).RosterDate = DirectCast(value, Object)
+        End Sub
+
+        Friend Sub SetSiteCode(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, Roster2.RosterRecord).SiteCode = DirectCast(value, Object)
+        End Sub
+
+        Friend Function GetSplitCount(ByVal target As Object) As Integer
+            Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Split)).Count
+        End Function
     End Module
 
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths

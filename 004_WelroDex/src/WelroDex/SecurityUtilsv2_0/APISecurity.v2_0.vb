@@ -215,5 +215,8 @@ Namespace WelroDex.SecurityUtilsv2_0
         End Function
 #End Region
 
+        Friend Function GetString(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
     End Module
 End Namespace

@@ -97,5 +97,9 @@ Partial Public Module modAPIStaffv2_0
         End Function
 
     End Class
+
+    Friend Function CreateObjectFromId(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
 End Module
 End Namespace

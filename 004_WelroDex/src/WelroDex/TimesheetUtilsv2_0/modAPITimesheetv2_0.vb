@@ -346,5 +346,40 @@ Partial Public Module modAPITimesheetv2_0
 
 #End Region
 
+    Friend Function LookupByIndex(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function CountGroups(ByVal groups As Object) As Integer
+        Return Global.CompilerShims.RosterHelpers.CountGroups(groups)
+    End Function
+
+    Friend Function GetActivePayGroup(ByVal groups As Object, ByVal AtPeriodStartDate As Date) As Object
+        Return Global.CompilerShims.RosterHelpers.GetActivePayGroup(groups, AtPeriodStartDate)
+    End Function
+
+    Friend Function GetDayByDate(ByVal days As Object, ByVal day As Date) As Object
+        Return Global.CompilerShims.RosterHelpers.GetDayByDate(days, day)
+    End Function
+
+    Friend Function GetRosterStartDate(ByVal rosterItem As Object) As Date
+        Return Global.CompilerShims.RosterHelpers.GetRosterStartDate(rosterItem)
+    End Function
+
+    Friend Function GetTimesheetEndDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetEndDate(timesheet)
+    End Function
+
+    Friend Function GetTimesheetStartDate(ByVal timesheet As Object) As Date
+        Return Global.WelroDex.clsSiteFiles.GetTimesheetStartDate(timesheet)
+    End Function
+
+    Friend Function GetStaffListCount(ByVal target As Object) As Integer
+        Return DirectCast(target, Generic.List(Of StaffListItem)).Count
+    End Function
+
+    Friend Function FindGroupIndex(ByVal payGroup As Object, ByVal groupName As Object) As Integer
+        Return Global.WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfGroup(DirectCast(payGroup, PayGroup), DirectCast(groupName, String))
+    End Function
 End Module
 End Namespace

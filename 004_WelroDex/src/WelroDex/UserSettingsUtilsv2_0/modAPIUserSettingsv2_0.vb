@@ -242,5 +242,144 @@ Partial Public Module modAPIUserSettingsv2_0
 
 #End Region
 
+    Friend Function GetMessageById(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function GetMyobAdvancedClientId(ByVal MYOBAdvanced As DBMYOBAdvanced) As String
+        Return Global.WelroDex.MappingUtilsv2_0.modAPIMappingsv2_0.GetMYOBAdvancedClientId(MYOBAdvanced)
+    End Function
+
+    Friend Function GetMyobAdvancedClientSecret(ByVal MYOBAdvanced As DBMYOBAdvanced) As String
+        Return Global.WelroDex.MappingUtilsv2_0.modAPIMappingsv2_0.GetMYOBAdvancedClientSecret(MYOBAdvanced)
+    End Function
+
+    Friend Function GetAllowAvailability(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowAvailability
+    End Function
+
+    Friend Function GetAllowBackDatedLeave(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowBackDatedLeave
+    End Function
+
+    Friend Function GetAllowBlankLocOnManualClock(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowBlankLocOnManualClock
+    End Function
+
+    Friend Function GetAllowMobileClockNotesOnDesktop(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowMobileClockNotesOnDesktop
+    End Function
+
+    Friend Function GetAllowViewCompleteRoster(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowViewCompleteRoster
+    End Function
+
+    Friend Function GetAllowViewingOfUnpublishedRoster(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowViewingOfUnpublishedRoster
+    End Function
+
+    Friend Function GetButtonTextForMobileClockNotesOnDesktop(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).ButtonTextForMobileClockNotesOnDesktop
+    End Function
+
+    Friend Function GetCredentials(ByVal target As Object) As Object
+        Return DirectCast(target, POSSalesSettings).Credentials
+    End Function
+
+    Friend Function GetDoNotAllowManualClockin(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).DoNotAllowManualClockin
+    End Function
+
+    Friend Function GetEmailStaffNotesToEmployer(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).EmailStaffNotesToEmployer
+    End Function
+
+    Friend Function GetEmailStaffOnLeaveChanges(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).EmailStaffOnLeaveChanges
+    End Function
+
+    Friend Function GetEnablePubchange(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).EnablePubchange
+    End Function
+
+    Friend Function GetFixedTextForMobileClockNotesOnDesktop(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).FixedTextForMobileClockNotesOnDesktop
+    End Function
+
+    Friend Function GetGpsAccuracyLow(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).GPSAccuracyLow
+    End Function
+
+    Friend Function GetLateClockSettingsJson(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).LateClockSettingsJSON
+    End Function
+
+    Friend Function GetLeaveBookingEnabled(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).LeaveBookingEnabled
+    End Function
+
+    Friend Function GetManPortAccess(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).ManPortAccess
+    End Function
+
+    Friend Function GetMaxLeaveCountForDay(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).MaxleaveCountForDay
+    End Function
+
+    Friend Function GetPubChangeFooter(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).PubChangeFooter
+    End Function
+
+    Friend Function GetRosterEnabled(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).RosterEnabled
+    End Function
+
+    Friend Function GetRosterPrintSurnameFirst(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).RosterPrintSurnameFirst
+    End Function
+
+    Friend Function GetSendEmailOnPubchange(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).SendEmailOnPubchange
+    End Function
+
+    Friend Function GetSiteEnabled(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).SiteEnabled
+    End Function
+
+    Friend Function GetSiteIsLive(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).SiteIsLive
+    End Function
+
+    Friend Function GetSiteTerminated(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).SiteTerminated
+    End Function
+
+    Friend Function GetSiteTimeOffsetId(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).SiteTimeOffsetID
+    End Function
+
+    Friend Function GetTreatFirstPubasPubchange(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).TreatFirstPubasPubchange
+    End Function
+
+    Friend Function GetUseDeptLevelEmailsForNotes(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).UseDeptLevelEmailsForNotes
+    End Function
+
+    Friend Sub SetPassword(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, POSSalesSettings.clPOSInterfaceCredentials).Password = DirectCast(value, String)
+    End Sub
+
+    Friend Sub SetServerName(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, POSSalesSettings).ServerName = DirectCast(value, String)
+    End Sub
+
+    Friend Sub SetStoreCode(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, POSSalesSettings).StoreCode = DirectCast(value, String)
+    End Sub
+
+    Friend Sub SetUsername(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, POSSalesSettings.clPOSInterfaceCredentials).Username = DirectCast(value, String)
+    End Sub
 End Module
 End Namespace

@@ -12,9 +12,12 @@ Namespace WelroDex.Xero
         Private RefreshToken As String
         Private RequestTimer As Stopwatch
         Private AuthorisedClientId As String
+        ' Repeats ClientId, HasStoredToken and PendingResponseKey of modXero.vb (line 45), the copies that are built.
+#If False Then
         Private ClientId As String
         Private HasStoredToken As Boolean
         Private PendingResponseKey As String
+#End If
 
 #Region "General Functions"
 

@@ -483,6 +483,14 @@ Namespace WelroDex.Xero
                 Me.TypeOfUnits = ""
             End Sub
 
+            Public Sub New(ByVal Name As String, ByVal Type As String, ByVal ID As String, ByVal RateType As String, ByVal TypeOfUnits As String)
+                Me.Name = Name
+                Me.Type = Type
+                Me.ID = ID
+                Me.RateType = RateType
+                Me.TypeOfUnits = TypeOfUnits
+            End Sub
+
         End Class
 
     End Module

@@ -294,6 +294,37 @@ Partial Public Module modXero
 
 #End Region
 
+    Friend Function LookupString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Function ConcatStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Function GetCurrentTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Function GetInstance() As frmImportAccruals
+        Return Global.WelroDex.frmImportAccruals.GetInstance()
+    End Function
+
+    Friend Function ToStringValue(ByVal text As Object) As Object
+        Return Global.CompilerShims.RosterHelpers.ToStringValue(text)
+    End Function
+
+    Friend Function GetExceptionMessage(ByVal target As Object) As Object
+        Return DirectCast(target, Exception).Message
+    End Function
 End Module
 
 End Namespace

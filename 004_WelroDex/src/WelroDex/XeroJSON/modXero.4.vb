@@ -44,7 +44,7 @@ Partial Public Module modXero
     ''' Certificate must be loaded with a private key before this runs.
     ''' </summary>
     Private Function CreateRsaSignature(data As String, secret As String) As String
-        Dim sha1 As New Security.Cryptography.SHA1CryptoServiceProvider
+        Dim sha1 As New System.Security.Cryptography.SHA1CryptoServiceProvider
         Dim sDataBuffer() As Byte
 
         sDataBuffer = ASCIIEncoding.ASCII.GetBytes(data)
@@ -52,13 +52,13 @@ Partial Public Module modXero
         Dim ms As New MemoryStream
         Try
             ' Hash the data so the formatter can sign the finalized hash.
-            Using cs As New Security.Cryptography.CryptoStream(ms, sha1, Security.Cryptography.CryptoStreamMode.Write)
+            Using cs As New System.Security.Cryptography.CryptoStream(ms, sha1, System.Security.Cryptography.CryptoStreamMode.Write)
                 cs.Write(sDataBuffer, 0, sDataBuffer.Length)
             End Using
 
             ' Create an RSAPKCS1SignatureFormatter object to sign the 
             ' PKCS#1 object.
-            Dim f As New Security.Cryptography.RSAPKCS1SignatureFormatter(Certificate.PrivateKey)
+            Dim f As New System.Security.Cryptography.RSAPKCS1SignatureFormatter(Certificate.PrivateKey)
 
             ' Sign the PKCS#1 object.
             f.SetHashAlgorithm("SHA1")

@@ -402,7 +402,7 @@ Namespace WelroDex.XeroJSON
                 TimesheetsListJSON = ""
                 ' Existing timesheets are looked up by the period end date. For each employee only
                 ' the first returned record is kept.
-                If Not GetAPIResponse(Form, PayrollFormat, GetString(176192), TimesheetsListJSON, StringResources2.StringTable.GetMessageText(176216), GetString(176314) & UrlEncodeString(StringResources2.StringTable.GetMessageText(176330) & Format(EndDate, StringResources2.StringTable.GetMessageText(176372)) & GetString(176400)), False, outError, False, False) Then
+                If Not GetAPIResponse(Form, PayrollFormat, GetString(176192), TimesheetsListJSON, StringResources2.StringTable.GetMessageText(176216), GetString(176314) & UrlEncode(StringResources2.StringTable.GetMessageText(176330) & Format(EndDate, StringResources2.StringTable.GetMessageText(176372)) & GetString(176400)), False, outError, False, False) Then
                     Return False
                 End If
                 ExistingTimesheets = JSONUtils.JSON_Deserialise(Of Timesheets)(TimesheetsListJSON)
@@ -419,7 +419,7 @@ Namespace WelroDex.XeroJSON
 
                 'Get the existing leave applications for the period
                 LeaveAppsJSON = ""
-                If Not GetAPIResponse(Form, PayrollFormat, GetString(176458), LeaveAppsJSON, StringResources2.StringTable.GetMessageText(176496), GetString(176314) & UrlEncodeString(StringResources2.StringTable.GetMessageText(176608) & Format(StartDate, GetString(176372)) & StringResources2.StringTable.GetMessageText(176654) & Format(EndDate, GetString(176372)) & GetString(176400)), False, outError, False, False) Then
+                If Not GetAPIResponse(Form, PayrollFormat, GetString(176458), LeaveAppsJSON, StringResources2.StringTable.GetMessageText(176496), GetString(176314) & UrlEncode(StringResources2.StringTable.GetMessageText(176608) & Format(StartDate, GetString(176372)) & StringResources2.StringTable.GetMessageText(176654) & Format(EndDate, GetString(176372)) & GetString(176400)), False, outError, False, False) Then
                     Return False
                 End If
                 LeaveApps = JSONUtils.JSON_Deserialise(Of Timesheets)(LeaveAppsJSON)

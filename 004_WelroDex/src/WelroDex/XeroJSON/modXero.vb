@@ -103,7 +103,7 @@ Namespace WelroDex.XeroJSON
                 End If
             End If
 
-            If _comodFiles.Access Then
+            If _comodFiles.Access.IsSystemEngineer Then
                 ' A closed form is disposed and cannot be shown again, so a new one is created.
                 If _comodMain.gfrmDebugAPI Is Nothing OrElse _comodMain.gfrmDebugAPI.IsDisposed Then
                     _comodMain.gfrmDebugAPI = New frmDebugAPI()
@@ -175,6 +175,9 @@ Namespace WelroDex.XeroJSON
 
         End Function
 
+        Friend Function GetString(ByVal id As Integer) As Object
+            Return Global.StringTable.StringTable.GetMessageText(id)
+        End Function
     End Module
 
 End Namespace

@@ -302,8 +302,8 @@ Namespace WelroDex.TimesheetUtilsv2_0._Day
 				' With SortByName set, only the staff name is compared, and departments and empty
 				' shifts play no part.
 				If mbSortByName Then
-					lNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-					rNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+					lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+					rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 					Return String.Compare(lNames, rNames)
 				End If
 
@@ -312,16 +312,16 @@ Namespace WelroDex.TimesheetUtilsv2_0._Day
 				If x.Splits.Count = 0 Then
 					If y.Splits.Count <> 0 Then Return 1
 
-					lNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-					rNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+					lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+					rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 					Return String.Compare(lNames, rNames)
 				End If
 
 				If y.Splits.Count = 0 Then Return -1
 
 				If x.Splits(0).Department = y.Splits(0).Department Then
-					lNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-					rNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+					lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+					rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 					Return String.Compare(lNames, rNames)
 				End If
 
@@ -376,47 +376,47 @@ Namespace WelroDex.TimesheetUtilsv2_0._Day
 				Select Case mSortMethod
 					Case enmTimeSort.ROSTER
 						If mbSortByName Then
-							lNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-							rNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 							Return String.Compare(lNames, rNames)
 						End If
 
 						If x.Splits.Count = 0 Then
 							If y.Splits.Count <> 0 Then Return 1
 
-							lNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-							rNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 							Return String.Compare(lNames, rNames)
 						End If
 
 						If y.Splits.Count = 0 Then Return -1
 
 						If x.Splits(0).Department = y.Splits(0).Department Then
-							lNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-							rNames = StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, True, mbShowSurnameLast, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 							Return String.Compare(lNames, rNames)
 						End If
 
 						Return String.Compare(x.Splits(0).Department, y.Splits(0).Department)
 					Case enmTimeSort.FIRST_NAME
-						lNames = StaffName(msSiteCode, mStaff, False, True, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-						rNames = StaffName(msSiteCode, mStaff, False, True, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+						lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, True, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+						rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, True, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 						Return String.Compare(lNames, rNames)
 					Case enmTimeSort.SURNAME
-						lNames = StaffName(msSiteCode, mStaff, False, False,
+						lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, False,
 																		  x.StaffCode, mIsUseXero,
 																		  mIsPayroll, False, False, "", False, False)
-						rNames = StaffName(msSiteCode, mStaff, False, False,
+						rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, False,
 																		   y.StaffCode, mIsUseXero,
 																		   mIsPayroll, False, False, "", False, False)
 						Return String.Compare(lNames, rNames)
 					Case enmTimeSort.PAYROLL_CODE
 						xPayrollCode = ""
 						yPayrollCode = ""
-						lNames = StaffName(msSiteCode, mStaff, False, False,
+						lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, False,
 																		 x.StaffCode, mIsUseXero,
 																		 mIsPayroll, False, False, xPayrollCode, False, False)
-						rNames = StaffName(msSiteCode, mStaff, False, False,
+						rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, False,
 																		   y.StaffCode, mIsUseXero,
 																		   mIsPayroll, False, False, yPayrollCode, False, False)
 						Return ComparePayrollCodes(lNames, rNames, xPayrollCode, yPayrollCode)
@@ -455,8 +455,8 @@ Namespace WelroDex.TimesheetUtilsv2_0._Day
 						' The staff name only breaks the tie when neither shift has a role. Two
 						' shifts with the same role compare as 0, with no name tiebreak.
 						If (xBlankRoleText = "") AndAlso (yBlankRoleText = "") Then
-							lNames = StaffName(msSiteCode, mStaff, False, True, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-							rNames = StaffName(msSiteCode, mStaff, False, True, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, True, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, True, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 							Return String.Compare(lNames, rNames)
 						End If
 						' The arguments are reversed, so roles sort in descending text order. A
@@ -488,8 +488,8 @@ Namespace WelroDex.TimesheetUtilsv2_0._Day
 						End If
 
 						If xDeptName = yDeptName Then
-							lNames = StaffName(msSiteCode, mStaff, False, True, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
-							rNames = StaffName(msSiteCode, mStaff, False, True, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							lNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, True, x.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
+							rNames = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(msSiteCode, mStaff, False, True, y.StaffCode, mIsUseXero, mIsPayroll, False, False, "", False, False)
 							Return String.Compare(lNames, rNames)
 						End If
 						Return String.Compare(xDeptName, yDeptName)
