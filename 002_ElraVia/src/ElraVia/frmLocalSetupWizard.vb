@@ -284,7 +284,7 @@ Partial Public Class frmLocalSetupWizard
 
         ' A negative user index turns off every password control together, so no password can be
         ' entered, confirmed or set from this form.
-        If modGlobals.oCurrentUser.nUserIndex < 0 Then
+        If _comodFiles.Access.LoggedInUserIndex < 0 Then
             radPassword.Enabled = False
             txtPassword.Enabled = False
             txtConfirmPassword.Enabled = False

@@ -264,5 +264,9 @@ Partial Module AccrualComparers
     Friend Function IsFormOpen(ByVal form As Object) As Boolean
         Return Global.App.RosterHelpers.IsFormOpen(form)
     End Function
+
+    Friend Function IsAllowed(ByVal access As Object, ByVal action As Global.WelroDex.enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, action)
+    End Function
 End Module
 End Namespace

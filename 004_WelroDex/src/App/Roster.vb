@@ -60,5 +60,17 @@ Public Delegate Sub DateSelectedHandler(ByVal DayText As String, ByVal DateText 
     Friend Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
         Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
     End Function
+
+    Friend Function GetTimesheetAt(ByVal timesheets As Object, ByVal index As Integer) As Object
+        Return DirectCast(timesheets, ObsaTo.Core.TimesheetList)(index)
+    End Function
+
+    Friend Function GetTimesheetDetailEndDate(ByVal target As Object) As Date
+        Return DirectCast(target, ObsaTo.Core.TimesheetDetail).EndDate
+    End Function
+
+    Friend Function IndexOfStaff(ByVal staff As Object, ByVal staffCode As Object, ByVal includeTerminated As Boolean) As Integer
+        Return DirectCast(staff, Global.WelroDex.clStaff).IndexOf(CStr(staffCode), includeTerminated)
+    End Function
 End Module
 End Namespace

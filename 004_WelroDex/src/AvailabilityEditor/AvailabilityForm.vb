@@ -247,5 +247,9 @@ Partial Friend Class AvailabilityForm
     Friend Shared Function GetTypeComboBox(ByVal target As Object) As Object
         Return DirectCast(target, AvailabilityForm).cboType
     End Function
+
+    Friend Shared Function GetEntryCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
 End Class
 End Namespace

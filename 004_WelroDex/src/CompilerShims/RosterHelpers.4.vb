@@ -150,6 +150,19 @@ Partial Module RosterHelpers
     End Sub
 
 
+    ''' <summary>
+    ''' The report wizard's steps, as the reports number them: sites, period, staff, then the
+    ''' report's own options.
+    ''' </summary>
+    Public Enum ListIndex
+        SelectSites = 0
+        SelectPeriod = 1
+        SelectStaff = 2
+        Staff = 2
+        StaffSelection = 2
+        SelectOptions = 3
+    End Enum
+
     Public Function GetListItemText(ByVal what As ListIndex) As String
 
         Dim RetS As String

@@ -487,6 +487,10 @@ Partial Module RosterHelpers
         Friend Shared Function TrimString(ByVal text As Object) As Object
             Return Global.WelroDex.frmSMSSend.TrimString(text)
         End Function
+
+        Friend Shared Function IndexOfSite2(ByVal sites As Object, ByVal siteName As Object) As Integer
+            Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+        End Function
     End Class
 
 End Module

@@ -348,5 +348,9 @@ Partial Class PrintOptionsForm
     Friend Shared Function GetStandardRadio(ByVal target As Object) As Object
         Return DirectCast(target, PrintOptionsForm).radStandard
     End Function
+
+    Friend Shared Sub SaveLocalOptions(ByVal form As Object)
+        Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
+    End Sub
 End Class
 End Namespace

@@ -193,5 +193,9 @@ FitAgain:
                 End With
             End If
         End Sub
+
+        Friend Function ApplyFontStyle(ByVal font As Object, ByVal style As FontStyle) As Font
+            Return New Font(DirectCast(font, Font), style)
+        End Function
     End Module
 End Namespace

@@ -25,8 +25,8 @@ Namespace GeoAddressLookup
             requests.Add(thirdRequest)
 
             'answers already known come from the cache
-            If CompilerShims.RosterHelpers.GetValues().ContainsKey(key) Then
-                result = CompilerShims.RosterHelpers.GetValues()(key)
+            If CompilerShims.RosterHelpers.Values.ContainsKey(key) Then
+                result = CompilerShims.RosterHelpers.Values(key)
                 Return result
             End If
 
@@ -45,11 +45,11 @@ Namespace GeoAddressLookup
 
                     ' The key was absent at the top. The Else covers it appearing during the
                     ' request and overwrites the entry without calling SyncFiles.
-                    If Not CompilerShims.RosterHelpers.GetValues().ContainsKey(key) Then
-                        CompilerShims.RosterHelpers.GetValues().Add(key, responseText)
+                    If Not CompilerShims.RosterHelpers.Values.ContainsKey(key) Then
+                        CompilerShims.RosterHelpers.Values.Add(key, responseText)
                         CompilerShims.RosterHelpers.SyncFiles(False)
                     Else
-                        CompilerShims.RosterHelpers.GetValues()(key) = responseText
+                        CompilerShims.RosterHelpers.Values(key) = responseText
                     End If
                     Exit Do
                 Catch ex As Exception
@@ -89,8 +89,8 @@ Namespace GeoAddressLookup
             Dim key As String = latitude & StringTable.StringTable.GetMessageText(21468) & longitude
 
             'answers already known come from the cache
-            If CompilerShims.RosterHelpers.GetValues().ContainsKey(key) Then
-                result = CompilerShims.RosterHelpers.GetValues()(key)
+            If CompilerShims.RosterHelpers.Values.ContainsKey(key) Then
+                result = CompilerShims.RosterHelpers.Values(key)
                 Return result
             End If
 
@@ -127,8 +127,8 @@ Namespace GeoAddressLookup
 
                     ' Only a successfully cut section is cached. It is never overwritten here,
                     ' because the key was absent at the top.
-                    If Not CompilerShims.RosterHelpers.GetValues().ContainsKey(key) Then
-                        CompilerShims.RosterHelpers.GetValues().Add(key, section)
+                    If Not CompilerShims.RosterHelpers.Values.ContainsKey(key) Then
+                        CompilerShims.RosterHelpers.Values.Add(key, section)
                         CompilerShims.RosterHelpers.SyncFiles(False)
                     End If
                 Catch ex As Exception
@@ -150,7 +150,7 @@ Namespace GeoAddressLookup
 
             ' The cache is checked here and again inside LookupAddress, so a hit never reaches the
             ' network.
-            If Not CompilerShims.RosterHelpers.GetValues().ContainsKey(key) Then
+            If Not CompilerShims.RosterHelpers.Values.ContainsKey(key) Then
                 CompilerShims.RosterHelpers.RunCycle(0, 1)
                 Select Case mode
                     Case LookupMode.Parse
@@ -162,7 +162,7 @@ Namespace GeoAddressLookup
                 End Select
             Else
                 CompilerShims.RosterHelpers.RunCycle(1, 0)
-                result = CompilerShims.RosterHelpers.GetValues()(key)
+                result = CompilerShims.RosterHelpers.Values(key)
             End If
 
             Return result

@@ -673,5 +673,21 @@ Partial Friend Class PrintOptionsForm
     Friend Shared Sub SetTitleBarText(ByVal target As Object, ByVal value As Object)
         Global.App.RosterSelection.DayGroupForm.SetTitleBarText(target, value)
     End Sub
+
+    Friend Shared Sub SetTitleBarHighlightOnClick(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, WelroDex.NewTitleBar).HighlightOnClick = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarTextStyle(ByVal target As Object, ByVal value As WelroDex.NewTitleBar.TEXT_STYLE)
+        DirectCast(target, WelroDex.NewTitleBar).TextStyle = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarTitleVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, WelroDex.NewTitleBar).TitleVisible = value
+    End Sub
+
+    Friend Shared Function GetDarkGrayColor() As Color
+        Return Color.DarkGray
+    End Function
 End Class
 End Namespace

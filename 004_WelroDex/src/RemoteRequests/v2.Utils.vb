@@ -225,7 +225,7 @@ Friend Module RequestHelper
                         Return staff
                     Case SportalRestAPI.restCMDType.ExternalSqlServerAccess
                         Dim commandType As SportalRestAPI.rest_modExternlSqlAccess.extSqlAccess.eSqlCommandType = JSONUtils.JSON_Deserialise(Of SportalRestAPI.rest_modExternlSqlAccess.extSqlAccess)(myutil.StringToFromB64(command.ActualCommandString(), StringTable.StringTable.GetMessageText(23586))).CommandType
-                        If commandType = SportalRestAPI.rest_modExternlSqlAccess.extSqlAccess.eSqlCommandType.query Then
+                        If commandType = SportalRestAPI.rest_modExternlSqlAccess.extSqlAccess.eSqlCommandType.select Then
                             myResultString = Mid(myResultString, 2, Len(myResultString) - 2)
                             Return GenericXmlSerializer.DeserializeObject(Of DataSet)(myutil.StringToFromB64(myResultString, StringTable.StringTable.GetMessageText(23586)))
                         ElseIf commandType = SportalRestAPI.rest_modExternlSqlAccess.extSqlAccess.eSqlCommandType.update Then

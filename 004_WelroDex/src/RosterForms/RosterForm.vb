@@ -321,5 +321,62 @@ Partial Friend Class RosterForm
     Friend Shared Function GetCheckedItems(ByVal target As Object) As Object
         Return DirectCast(target, uctComboboxChecklist).CheckedItems
     End Function
+
+    Friend Function GetUpdateTimer() As Windows.Forms.Timer
+        Return tmrUpdate
+    End Function
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function IsAdminUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function IsSystemEngineerLoggedIn(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function ShowMessage(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function ConvertToPrintingStaff(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Shared Function GetListItemCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function ShowDialogOwned(ByVal form As Object, ByVal owner As Object) As DialogResult
+        Return DirectCast(form, Form).ShowDialog(DirectCast(owner, IWin32Window))
+    End Function
+
+    Friend Shared Function ContainsFinalisedDate(ByVal finalisedRosters As Object, ByVal value As Date) As Boolean
+        Return DirectCast(finalisedRosters, Global.WelroDex.clFinalisedRosters).ContainsDate(value)
+    End Function
+
+    Friend Shared Function GetCheckedItemCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Sub RemoveDateAt(ByVal finalisedRosters As Object, ByVal index As Integer)
+        DirectCast(finalisedRosters, Global.WelroDex.clFinalisedRosters).RemoveAt(index)
+    End Sub
+
+    Friend Shared Sub SetChecklistItemChecked(ByVal checklist As Object, ByVal index As Integer, ByVal value As Boolean)
+        DirectCast(checklist, Global.WelroDex.uctComboboxChecklist).SetItemChecked(index, value)
+    End Sub
 End Class
 End Namespace

@@ -58,7 +58,7 @@ Partial Class RosterEditor
         nlbtnFinalise.Visible = GarviDex.AllowFinalisingRosters
 
         ' Overtime indication follows the roster colour option.
-        mbIndicateOT = LOCOpts.Roster.Colours.RostersIndicateOvertime
+        mbIndicateOT = _comodFiles.Colours.IndicateOT
 
         'Reset font size
         If LOCOpts.Roster.NLRosterTabsOverride Then

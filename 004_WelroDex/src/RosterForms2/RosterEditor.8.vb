@@ -169,7 +169,7 @@ Partial Friend Class RosterEditor
                     End If
                     App.RosterHelpers.CurrentStaff = ConvertToclStaffForPrinting(_comodFiles.StaffAPI)
 
-                    Read(Me.ParentForm, Cloud.Session.modSession.Username, TimesheetType.Chronological, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, _timesheet, False)
+                    TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(Me.ParentForm, Cloud.Session.modSession.Username, TimesheetType.ORIGINAL, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, _timesheet, False)
                     _submittedRecord = ConvertToclSubmittedForPrinting(App.RosterHelpers.RosterDate, _timesheet, False, Nothing)
                 End If
             Else

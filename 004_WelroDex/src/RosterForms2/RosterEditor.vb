@@ -607,6 +607,62 @@ Partial Friend Class RosterEditor
     Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
         Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
     End Function
+
+    Friend Shared Function GetBlackColour2() As Color
+        Return Color.Black
+    End Function
+
+    Friend Shared Function GetMaroonColour() As Color
+        Return Color.Maroon
+    End Function
+
+    Friend Shared Function GetTransparentColour() As Color
+        Return Color.Transparent
+    End Function
+
+    Friend Shared Function GetWhiteColour() As Color
+        Return Color.White
+    End Function
+
+    Friend Shared Function ConvertRosterForPrinting2(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function GetControlsCollection(ByVal target As Object) As Object
+        Return DirectCast(target, Control).Controls
+    End Function
+
+    Friend Shared Function IsSystemEngineerUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Sub PerformLayoutOfControl(ByVal target As Object)
+        DirectCast(target, Control).PerformLayout()
+    End Sub
+
+    Friend Shared Sub SaveLocalOptions(ByVal form As Object)
+        Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
+    End Sub
+
+    Friend Shared Sub SetComboItemChecked(ByVal combo As Object, ByVal index As Integer, ByVal checked As Boolean)
+        DirectCast(combo, Global.WelroDex.NewCombo).SetItemChecked(index, checked)
+    End Sub
+
+    Friend Shared Sub SuspendLayoutOfControl(ByVal target As Object)
+        DirectCast(target, Control).SuspendLayout()
+    End Sub
+
+    Friend Shared Function GetPathValue(ByVal paths As Object, ByVal firstKey As Object, ByVal secondKey As Object) As Object
+        Return Global.WelroDex.frmMultiSiteTimeSheets.GetPathByKeys(paths, firstKey, secondKey)
+    End Function
+
+    Friend Shared Sub SetButtonUseVisualStyleColour(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, ButtonBase).UseVisualStyleBackColor = value
+    End Sub
+
+    Friend Shared Sub SetControlChildIndex(ByVal controls As Object, ByVal child As Object, ByVal index As Integer)
+        DirectCast(controls, Control.ControlCollection).SetChildIndex(DirectCast(child, Control), index)
+    End Sub
 End Class
 
 End Namespace

@@ -125,5 +125,9 @@ Partial Friend Class RosterPrintForm
     Friend Shared Function GetSelectedIndex(ByVal target As Object) As Integer
         Return DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex
     End Function
+
+    Friend Function GetPrinter() As clPrint
+        Return _rosterPrinter
+    End Function
 End Class
 End Namespace

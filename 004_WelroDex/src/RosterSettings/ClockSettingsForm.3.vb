@@ -6,13 +6,13 @@ Namespace RosterSettings
 
         Private Sub LoadSiteSettings()
             'rotating rosters
-            ckbUseRotatingRosters(False) = _comodFiles.SiteSettings.RotatingRosters.Use
+            chkRotate(False) = _comodFiles.SiteSettings.RotatingRosters.Use
             ' A stored value outside the control's Minimum to Maximum range throws, and the
             ' control falls back to 1.
             Try
-                updRotatingDaysWeeks.Value = _comodFiles.SiteSettings.RotatingRosters.WeekCount
+                updRotate.Value = _comodFiles.SiteSettings.RotatingRosters.WeekCount
             Catch ex As Exception
-                updRotatingDaysWeeks.Value = 1
+                updRotate.Value = 1
             End Try
 
             Try
@@ -31,19 +31,19 @@ Namespace RosterSettings
 
             'show roster from
             Try
-                dtpStartDateOfTimesheet.Value = _comodFiles.SiteSettings.StartDateOfFirstTimesheet
+                dtpFirstTimesheet.Value = _comodFiles.SiteSettings.StartDateOfFirstTimesheet
             Catch
                 Dim firstdate As Date = Now
                 Do While Weekday(firstdate, vbMonday) - 1 <> _comodFiles.GarviDex.StartingWeekDayIndex
                     firstdate = firstdate.AddDays(1)
                 Loop
-                dtpStartDateOfTimesheet.Value = firstdate
+                dtpFirstTimesheet.Value = firstdate
             End Try
 
             chkShowYesterday.Checked = _comodFiles.SiteSettings.TCP.ShowYesterdaysEOD
             ' On failure the picker keeps whatever value it already had.
             Try
-                dtpYesterday.Value = _comodFiles.SiteSettings.TCP.ShowYesterdaysEODBefore
+                dtpYesterdaysEODBefore.Value = _comodFiles.SiteSettings.TCP.ShowYesterdaysEODBefore
             Catch
             End Try
 
@@ -54,40 +54,40 @@ Namespace RosterSettings
             End Try
 
             chkShowWhenLate.Visible = _comodFiles.GarviDex.LateClockMessage
-            updLateTolerance.Visible = _comodFiles.GarviDex.LateClockMessage
+            updLateMinutes.Visible = _comodFiles.GarviDex.LateClockMessage
             chkShowWhenLate.Checked = _comodFiles.SiteSettings.TCP.ShowWhenLate
             ' Unlike the values above, this is set without a Try, so an out-of-range stored value
             ' raises out of this method.
-            updLateTolerance.Value = _comodFiles.SiteSettings.TCP.LateMinutes
+            updLateMinutes.Value = _comodFiles.SiteSettings.TCP.LateMinutes
 
             'mobile clock
-            grpMobileClock.Visible = _comodFiles.GarviDex.EnableMobileApp
-            grpMobileClock(False) = _comodFiles.SiteSettings.EnableMobileClockProximityCheck
+            chkEnableMobileClockProximity.Visible = _comodFiles.GarviDex.EnableMobileApp
+            chkEnableMobileClockProximity(False) = _comodFiles.SiteSettings.EnableMobileClockProximityCheck
 
             'clockons and clockoffs
             Dim DefPay As clSiteSettings.clDefaultPay = _comodFiles.SiteSettings.TCP.DefaultPays
             ' Both pay-by-roster methods share the four in/out tolerances. The variant that
             ' excludes employees without clock times is kept only through chkClearSplits.
             If DefPay.DefaultMethod = modEnums.enmDefaultMethod.PAY_BY_ROSTER OrElse DefPay.DefaultMethod = modEnums.enmDefaultMethod.PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES Then
-                updClockInLateTolerance.Value = DefPay.ClockInTolerance
-                updClockOutEarlyTolerance.Value = DefPay.ClockOutTolerance
-                updClockInEarlyTolerance.Value = DefPay.ClockInEarlyTolerance
-                updClockOutLateTolerance.Value = DefPay.ClockOutLateTolerance
+                updClockInLate.Value = DefPay.ClockInTolerance
+                updClockOutEarly.Value = DefPay.ClockOutTolerance
+                updClockInEarly.Value = DefPay.ClockInEarlyTolerance
+                updClockOutLate.Value = DefPay.ClockOutLateTolerance
                 grpPayByRoster.Checked = True
-                chkClearSplits.Checked = DefPay.DefaultMethod = modEnums.enmDefaultMethod.PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES
+                chkClearSplitsWithNoClockTimes.Checked = DefPay.DefaultMethod = modEnums.enmDefaultMethod.PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES
             Else
                 ' The clock-times method uses ClockInTolerance and ClockOutTolerance as single
                 ' tolerances rather than as late and early ones.
                 updClockInTolerance.Value = DefPay.ClockInTolerance
                 updClockOutTolerance.Value = DefPay.ClockOutTolerance
-                chkEnableBreakTolerance.Checked = DefPay.UseBreakTolerance
+                grpBreakTolerance.Checked = DefPay.UseBreakTolerance
                 updBreakTolerance.Value = DefPay.BreakTolerance
                 grpPayByClockTimes.Checked = True
             End If
             DefPay = Nothing
 
             'break details
-            grpInsertForBreaks(False) = _comodFiles.SiteSettings.Breaks.Use
+            grpInsertBreaks(False) = _comodFiles.SiteSettings.Breaks.Use
             Try
                 updBreakMinutes.Value = _comodFiles.SiteSettings.Breaks.InsertMinutes
             Catch ex As Exception
@@ -127,16 +127,16 @@ Namespace RosterSettings
             End Select
 
             ' This relies on both prompt checkboxes already holding their stored values.
-            pnlClockOnActions.Enabled = chkRolePromptInTime.Checked OrElse chkDeptPromptInTime.Checked
+            pnlClockOnDeptOrRoleActions.Enabled = chkRolePromptInTime.Checked OrElse chkDeptPromptInTime.Checked
 
-            chkShowAllDepartmentsInTimeview(False) = _comodFiles.SiteSettings.AllowDeptFilteringInTime
+            chkDeptFilterInTime1(False) = _comodFiles.SiteSettings.AllowDeptFilteringInTime
             chkDisableShowingStaffFromFilter.Checked = _comodFiles.SiteSettings.DisableShowingStaffFromFilter
 
             'sales and wages
             chkShowSales(False) = _comodFiles.SiteSettings.ShowSales
             radGP.Checked = Not _comodFiles.SiteSettings.UseSales
-            updWagePercentTolerance.Value = _comodFiles.SiteSettings.WagePercentTolerance
-            chkHighlightAboveTolerance(False) = _comodFiles.SiteSettings.HighlightAboveWageTolerance
+            updWagePercent.Value = _comodFiles.SiteSettings.WagePercentTolerance
+            chkHighlightPercent(False) = _comodFiles.SiteSettings.HighlightAboveWageTolerance
             chkSalesPercentByDept.Checked = _comodFiles.SiteSettings.SiteLevelSalesByDepartment
             chkSnapPaid.Checked = _comodFiles.SiteSettings.SnapPaid
 
@@ -149,7 +149,7 @@ Namespace RosterSettings
             chkSalesPercentByDept.Enabled = _comodFiles.SiteSettings.SiteLevelSalesByDepartment OrElse _comodFiles.Depts.Use
 
             chkUseCombinedLeaveForm.Checked = _comodFiles.SiteSettings.UseCombinedLeaveForm
-            chkStaffOnboarding.Checked = _comodFiles.SiteSettings.StaffOnboardingEnabled
+            chkEnableStaffOnboarding.Checked = _comodFiles.SiteSettings.StaffOnboardingEnabled
 
             ' This runs after every Checked assignment above, so the stored pay method stays
             ' visible but cannot be changed.

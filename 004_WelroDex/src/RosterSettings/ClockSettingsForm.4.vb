@@ -232,7 +232,7 @@ Partial Friend Class ClockSettingsForm
 
             With .TCP
 
-                .ShowYesterdaysEOD = chkShowPrevDayDefaults.Checked
+                .ShowYesterdaysEOD = chkShowYesterday.Checked
                 .ShowYesterdaysEODBefore = CType(GetYesterdaysEodBeforePicker(Me), DateTimePicker).Value
                 .ShowWhenLate = chkShowWhenLate.Checked
                 .LateMinutes = CInt(updLateMinutes.Value)
@@ -242,15 +242,15 @@ Partial Friend Class ClockSettingsForm
             With .RotatingRosters
 
                 .Use = chkRotate.Checked
-                .WeekCount = CInt(updWeekCount.Value)
+                .WeekCount = CInt(updRotate.Value)
                 .StartDate = dtpRotate.Value.Date
 
             End With
 
             .EnableClockNotes = chkEnableClockNotes.Checked
-            .SecondsForClockNotes = CInt(updShowClockNotesTime.Value)
+            .SecondsForClockNotes = CInt(updSecondsForNotes.Value)
             .SnapPaid = chkSnapPaid.Checked
-            .ClockRoleDeptMandatory = chkClockRoleDeptMandatory.Checked
+            .ClockRoleDeptMandatory = chkClockDeptRoleMandatory.Checked
             .EnableMobileClockProximityCheck = CType(GetMobileClockProximityCheck(Me), uctGroupCheck).Checked
 
             With .TCP.DefaultPays
@@ -293,7 +293,7 @@ Partial Friend Class ClockSettingsForm
 
                     ' The break tolerance settings are written only in pay-by-clock-times mode. In
                     ' pay-by-roster mode they keep their previous values.
-                    .UseBreakTolerance = chkUseBreakTolerance.Checked
+                    .UseBreakTolerance = grpBreakTolerance.Checked
                     .BreakTolerance = CInt(updBreakTolerance.Value)
 
                 End If
@@ -302,20 +302,20 @@ Partial Friend Class ClockSettingsForm
 
             With .Breaks
 
-                .Use = grpBreaks.Checked
+                .Use = grpInsertBreaks.Checked
                 .InsertMinutes = CInt(updBreakMinutes.Value)
-                .InsertWhenLongerThan = CInt(updBreakLength.Value)
+                .InsertWhenLongerThan = CInt(updBreakLonger.Value)
 
             End With
 
             .ShowSales = chkShowSales.Checked
-            .UseSales = chkSalesPercent.Checked
+            .UseSales = radSales.Checked
 
-            .WagePercentTolerance = CSng(updWagePercentTolerance.Value)
+            .WagePercentTolerance = CSng(updWagePercent.Value)
             .HighlightAboveWageTolerance = chkHighlightPercent.Checked
             .UseLinkedRoles = chkUseLinkedRoles.Checked
             .PromptForRoleAtClockon = CType(GetRolePromptInTimeCheck(Me), CheckBox).Checked
-            .PromptForDeptAtClockon = chkPromptForDeptAtClockon.Checked
+            .PromptForDeptAtClockon = chkDeptpromptintime.Checked
 
             ' The first checked radio wins. If neither is checked, no end-of-day action is stored.
             If CType(GetFillFwdAndBackRadio(Me), RadioButton).Checked Then
@@ -335,7 +335,7 @@ Partial Friend Class ClockSettingsForm
             .AllowDeptFilteringInTime = chkDeptFilterInTime1.Checked
             .DisableShowingStaffFromFilter = chkDisableShowingStaffFromFilter.Checked
             .SiteLevelSalesByDepartment = chkSalesPercentByDept.Checked
-            .StaffOnboardingEnabled = chkStaffOnboardingEnabled.Checked
+            .StaffOnboardingEnabled = chkEnableStaffOnboarding.Checked
             .UseCombinedLeaveForm = CType(GetUseCombinedLeaveFormCheck(Me), CheckBox).Checked
 
         End With

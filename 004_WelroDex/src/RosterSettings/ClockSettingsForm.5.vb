@@ -55,13 +55,13 @@ Partial Friend Class ClockSettingsForm
         Dim dt As DataTable = Nothing
         Dim dtReturned As Object
 
-        Dim rosterAPI As New clsDramerexAPI(modDramerex.WhichDramerexServer, True, 600000)
+        Dim rosterAPI As New clsSportalAPI(modSportal.WhichSportalServer, True, 600000)
         With _comodFiles.PubHols
             Dim strSQL As String = ""
             strSQL = CStr(LookupControlById(407766))
             strSQL = strSQL & StringTable.StringTable.GetMessageText(407870)
             strSQL &= CStr(LookupControlById(407924))
-            dtReturned = rosterAPI.RunAPIQuery(strSQL, clsDramerexAPI_Base.eApiCallType.SQLQuery, clsDramerexAPI_Base.eReturnAs.VbDatatable, 2)
+            dtReturned = rosterAPI.RunAPIQuery(strSQL, clsSportalAPI_Base.eApiCallType.SQLQuery, clsSportalAPI_Base.eReturnAs.VbDatatable, 2)
         End With
 
         ' Any other return ends the load without a message.
@@ -90,11 +90,11 @@ Partial Friend Class ClockSettingsForm
 
         ' Runs only after the modal dialog closes. If the site code resolves to nothing, the check
         ' box and the stored site setting are both turned off so they agree.
-        If ResolveSetting(GetDramerexSiteCode()) Is Nothing Then
+        If OnBoardingSupport.SportalHelpers.LoadOnBoardingConfig(CStr(GetSportalSiteCode())) Is Nothing Then
             CType(GetStaffOnboardingCheck(Me), uctGroupCheck)(False) = False
 
-            With _comodFiles
-                .SiteSettings.StaffOnboardingEnabled = False
+            With _comodFiles.SiteSettings
+                .StaffOnboardingEnabled = False
             End With
         End If
     End Sub

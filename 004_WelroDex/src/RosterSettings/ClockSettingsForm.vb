@@ -264,5 +264,13 @@ Partial Friend Class ClockSettingsForm
     Friend Shared Function IsChecked(ByVal target As Object) As Boolean
         Return DirectCast(target, CheckBox).Checked
     End Function
+
+    Friend Shared Sub SetOptionChecked(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, WelroDex.uctGroupOption).Checked = value
+    End Sub
+
+    Friend Shared Function GetSportalSiteCode() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
 End Class
 End Namespace

@@ -82,5 +82,13 @@ Partial Class StaffListForm
     Friend Shared Function GetTotalStaffLabel(ByVal target As Object) As Object
         Return DirectCast(target, StaffListForm).lblTotalStaff
     End Function
+
+    Friend Shared Function GetSelectedKey(ByVal target As Object) As Object
+        Return DirectCast(target, WelroDex.uctSortedCombo).SelectedKey
+    End Function
+
+    Friend Shared Function IsSystemEngineerLoggedIn(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
 End Class
 End Namespace

@@ -92,7 +92,7 @@ Partial Public Class ClockOnRoleReport
             ' The offer to open the file comes only after the save succeeds. A failure while
             ' opening is also reported by the handler below.
             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(497204), MsgBoxStyle.YesNo, Nothing) = System.Windows.Forms.DialogResult.Yes Then
-                fileUtils.OpenFile(dlg.FileName)
+                fileUtils.OpenDefFile(dlg.FileName)
             End If
         Catch ex As Exception
             msg = ex.Message

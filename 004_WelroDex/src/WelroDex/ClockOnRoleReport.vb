@@ -186,5 +186,41 @@ Partial Public Class ClockOnRoleReport
     Friend Shared Sub SetGridDataSource(ByVal target As Object, ByVal value As Object)
         Global.WelroDex.frmStaffEdit_API.SetGridDataSource(target, value)
     End Sub
+
+    Friend Shared Function AddDateInterval(ByVal interval As DateInterval, ByVal number As Double, ByVal value As Date) As Date
+        Return DateAdd(interval, number, value)
+    End Function
+
+    Friend Shared Function CompareTextValues(ByVal left As Object, ByVal right As Object, Optional ByVal textCompare As Boolean = False) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function FormatTime(ByVal time As Object) As Object
+        Return DirectCast(time, Global.WelroDex.clTime).ToString()
+    End Function
+
+    Friend Shared Function GetLeftText(ByVal text As Object, ByVal length As Integer) As Object
+        Return Strings.Left(CStr(text), length)
+    End Function
+
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function EndsWithText(ByVal text As Object, ByVal suffix As Object) As Boolean
+        Return CStr(text).EndsWith(CStr(suffix))
+    End Function
+
+    Friend Shared Function GetLeaveDate(ByVal leaveDate As Object) As Date
+        Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getDateOfLeave
+    End Function
+
+    Friend Shared Function AddDataRow(ByVal rows As Object, ByVal values As Object) As Object
+        Return DirectCast(rows, DataRowCollection).Add(DirectCast(values, Object()))
+    End Function
+
+    Friend Shared Function GetLeaveStaffCode(ByVal leaveDate As Object) As Object
+        Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getStaffCode
+    End Function
 End Class
 End Namespace

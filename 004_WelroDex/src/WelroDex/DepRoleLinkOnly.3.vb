@@ -2,8 +2,11 @@ Namespace WelroDex
 Partial Public Class DepRoleLinkOnly
     Inherits System.Windows.Forms.Form
 
+    ' repeat lvadd and lvremove, the list menu items InitializeComponent creates (DepRoleLinkOnly.vb)
+#If False Then
     Friend WithEvents _addRoleMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _removeMenuItem As System.Windows.Forms.ToolStripMenuItem
+#End If
 
 #Region "Loading Methods"
     ''' <summary>
@@ -114,14 +117,14 @@ Partial Public Class DepRoleLinkOnly
         ' current view.
         If UserView = tUserView.DepartmentTree Then
             AddTo.Text = "Add to"
-            _addRoleMenuItem.Text = AddTo.Text
+            lvadd.Text = AddTo.Text
             RemoveFrom.Text = "List"
-            _removeMenuItem.Text = RemoveFrom.Text
+            lvremove.Text = RemoveFrom.Text
         Else
             AddTo.Text = "Roles"
-            _addRoleMenuItem.Text = AddTo.Text
+            lvadd.Text = AddTo.Text
             RemoveFrom.Text = "Remove from Department"
-            _removeMenuItem.Text = RemoveFrom.Text
+            lvremove.Text = RemoveFrom.Text
         End If
     End Sub
 #End Region

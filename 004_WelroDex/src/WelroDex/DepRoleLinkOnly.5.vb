@@ -30,8 +30,8 @@ Partial Public Class DepRoleLinkOnly
             .BeginUpdate()
             .Items.Clear()
             .View = View.LargeIcon
-            .LargeImageList = IL
-            .SmallImageList = IL
+            .LargeImageList = ImageList1
+            .SmallImageList = ImageList1
             .Columns.Clear()
 
             Gp = New System.Windows.Forms.ListViewGroup("Accessing", "Roles")

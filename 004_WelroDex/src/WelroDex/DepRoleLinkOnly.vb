@@ -43,9 +43,9 @@ Partial Public Class DepRoleLinkOnly
     Friend WithEvents AddTo As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RemoveFrom As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ListViewContextMenu As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents lvaddRole As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lvadd As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents lvremove As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ListViewImageList As System.Windows.Forms.ImageList
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
     Friend WithEvents pnlLink As System.Windows.Forms.Panel
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents OkButton As System.Windows.Forms.Button

@@ -28,7 +28,7 @@ Public Class FlexGroupControl
     Public Event Customised(ByVal sender As Object, ByVal ActionPerformed As eCustomisationAction)
     Public Event ShowGridCounts()
 
-    Private ReadOnly _grid As C1FlexGrid
+    Private _grid As C1FlexGrid
     Private ReadOnly _groupBar As FlowLayoutPanel
     Private ReadOnly _groups As New List(Of String)
     Private _filterRow As Boolean
@@ -67,10 +67,26 @@ Public Class FlexGroupControl
         AddHandler _grid.AfterDataRefresh, AddressOf Grid_AfterDataRefresh
     End Sub
 
-    Public ReadOnly Property Grid As C1FlexGrid
+    ''' <summary>
+    ''' Setting it puts another grid in the control's place, with the same handlers.
+    ''' </summary>
+    Public Property Grid As C1FlexGrid
         Get
             Return _grid
         End Get
+        Set(value As C1FlexGrid)
+            If value Is Nothing OrElse value Is _grid Then Return
+            RemoveHandler _grid.AfterSort, AddressOf Grid_AfterSort
+            RemoveHandler _grid.AfterDataRefresh, AddressOf Grid_AfterDataRefresh
+            Me.Controls.Remove(_grid)
+            _grid = value
+            _grid.Dock = DockStyle.Fill
+            Me.Controls.Add(_grid)
+            _grid.BringToFront()
+            _styleGroup = If(_grid.Styles.Contains("Group"), _grid.Styles("Group"), _grid.Styles.Add("Group"))
+            AddHandler _grid.AfterSort, AddressOf Grid_AfterSort
+            AddHandler _grid.AfterDataRefresh, AddressOf Grid_AfterDataRefresh
+        End Set
     End Property
 
     ''' <summary>

@@ -288,6 +288,11 @@ Public Class NewCombo
             End If
         End Set
     End Property
+    ''' <summary>
+    ''' Text of the tick box in the popup that checks or clears every item of a check-box combo.
+    ''' </summary>
+    Public Property SelectAllText As String = "Select All"
+
     Public Property TextDisplayPrefix As String
         Get
             TextDisplayPrefix = lsTextDisplayPrefix

@@ -242,6 +242,22 @@ Public Class NewTitleBar
         End Set
     End Property
     ''' <summary>
+    ''' Top and bottom colours of a shaded bar. Unset, the bar is filled with BackColor alone.
+    ''' </summary>
+    Public Property BackColor_Gradient1 As Color = Color.Empty
+    Public Property BackColor_Gradient2 As Color = Color.Empty
+
+    Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
+        If BackColor_Gradient1.IsEmpty OrElse BackColor_Gradient2.IsEmpty OrElse Me.Width <= 0 OrElse Me.Height <= 0 Then
+            MyBase.OnPaintBackground(e)
+            Return
+        End If
+        Using brush As New Drawing2D.LinearGradientBrush(Me.ClientRectangle, BackColor_Gradient1, BackColor_Gradient2, Drawing2D.LinearGradientMode.Vertical)
+            e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Read at Load to attach the region handlers, and on each drag for the border shape. Changing
     ''' it after Load does not add or remove those handlers.
     ''' </summary>

@@ -73,7 +73,7 @@ Public Class ReportGenSampleCollector
                 End If
             Next
 
-            For Each site In Access.Sites
+            For Each site As clAccess.Site In Access.Sites
                 ' Sites that are not available get no row.
                 If Not Access.SiteIsAvailable(site.Username) Then Continue For
                 .AddItem("")

@@ -7,24 +7,24 @@ Namespace WelroDex
         Public Sub LoadRoster()
             ' Both a week and a department must be selected. CDate below throws if the week text
             ' is not a date.
-            If cmbWeeks.SelectedIndex < 0 Then Exit Sub
+            If cmbroster.SelectedIndex < 0 Then Exit Sub
             If cmbDepts.SelectedIndex < 0 Then Exit Sub
 
             _isInitialized = True
 
             Dim R3 As New clRoster
-            Dim SD As Date = CDate(cmbWeeks.Text)
+            Dim SD As Date = CDate(cmbroster.Text)
             ' StartDate keeps the first day because SD is advanced by the caption loop and ends
             ' thirteen days later.
-            Dim StartDate As Date = CDate(cmbWeeks.Text)
+            Dim StartDate As Date = CDate(cmbroster.Text)
 
-            If _cycleLength = 7 Then SplitContDetailedWeekView.Panel2Collapsed = True
+            If _cycleLength = 7 Then SplitContWeeks.Panel2Collapsed = True
 
             Dim splits As String = cmbDepts.Text
             ' Index 0 means every department, whatever its text says.
             If cmbDepts.SelectedIndex = 0 Then splits = "All"
 
-            With grdSummary
+            With grdStaff
                 ' Shrinking to one row first drops the rows from the previous load before the
                 ' header rows are restored.
                 .Rows.Count = 1
@@ -54,13 +54,13 @@ Namespace WelroDex
 
             ' Painting is suspended while rows are added, and turned back on before totals and
             ' sizing.
-            grdWeek.Redraw = False
+            grdWeek1.Redraw = False
             grdWeek2.Redraw = False
 
             Dim nGrid As C1.Win.C1FlexGrid.C1FlexGrid
 
             For gridNo As Integer = 1 To 2
-                If gridNo = 1 Then nGrid = grdWeek Else nGrid = grdWeek2
+                If gridNo = 1 Then nGrid = grdWeek1 Else nGrid = grdWeek2
 
                 '1. Update the Grid
                 With nGrid
@@ -116,7 +116,7 @@ Namespace WelroDex
                 End With
             Next
 
-            nGrid = grdWeek
+            nGrid = grdWeek1
 
             Dim dLoop As Integer
             Dim [cDate] As Date
@@ -145,7 +145,7 @@ Namespace WelroDex
                 Next
             Next
 
-            With grdWeek
+            With grdWeek1
                 .Redraw = True
                 If .Rows.Count > .Rows.Fixed Then
                     ' Sums the Total column over the data rows into the last header row. This is

@@ -90,7 +90,7 @@ Partial Public Class RetroRoster
             ' The row just above the data holds the hours total for this date.
             WhichGrid(.Rows.Fixed - 1, ColumnFind + 2) = .Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, .Rows.Fixed, ColumnFind + 2, .Rows.Count - 1, ColumnFind + 2)
 
-            AddStaff(Staffcode, thisspan.Span.TotalMinutes / 60, WhichGrid)
+            AddStaff(Staffcode, thisspan.Span.Minutes / 60, WhichGrid)
         End With
     End Sub
 

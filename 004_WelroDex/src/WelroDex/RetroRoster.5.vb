@@ -10,6 +10,16 @@ Partial Public Class RetroRoster
 
     Private mainGrid As C1.Win.C1FlexGrid.C1FlexGrid
 
+    ''' <summary>The key column of the week grids, which holds each row's staff code.</summary>
+    Private Const C_VALUE As String = "<KeyColumn>"
+    ''' <summary>Message 244 of the message titles: the loading progress title.</summary>
+    Private Const MSG_000244 As Integer = 244
+    ' Header and footer of a printed week.
+    Private Const WEEK As String = "Week "
+    Private Const NAME_DATE_LINE As String = "Printed "
+    Private Const DATE_ymd As String = "yyyy-MM-dd"
+    Private Const D_VBar As String = " |"
+
     Private Sub ShowLoadingProgress(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Repainting of both week grids is suspended while LoadRoster runs inside the modal
         ' dialog. It resumes once, after the dialog closes.

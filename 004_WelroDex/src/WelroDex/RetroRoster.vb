@@ -132,6 +132,10 @@ Partial Public Class RetroRoster
     Friend Shared Function GetRows(ByVal target As Object) As Object
         Return DirectCast(target, C1.Win.C1FlexGrid.C1FlexGrid).Rows
     End Function
+
+    Friend Shared Sub SetFixedRows(ByVal rows As Object, ByVal value As Integer)
+        DirectCast(rows, C1.Win.C1FlexGrid.RowCollection).Fixed = value
+    End Sub
 End Class
 
 End Namespace

@@ -184,7 +184,7 @@ Partial Public Class RosterStrip
         If mAction.BreakMinutes > Splits.Count - 1 Then Exit Sub
 
         'check that the split is longer than 60 minutes
-        If Splits(mAction.BreakMinutes).Span.Duration <= 60 Then
+        If Splits(mAction.BreakMinutes).Span.Minutes <= 60 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me.ParentForm, "Not possible to Insert multi patient in a Shift that is less then 60 minutes : ", MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
         End If

@@ -424,7 +424,7 @@ Partial Public Class RosterStrip
     End Property
 
     Public Function GetTimeX(ByVal CheckTime As clTime) As Integer
-        Return mBlocks.BlockFromTime(CheckTime)
+        Return mBlocks.StartTimePos(CheckTime)
     End Function
 
     Public Overloads Sub RefreshOptions(ByVal MinimumSplitMins As Integer, _

@@ -79,9 +79,9 @@ Namespace WelroDex
 
             ' Hour lines start at the whole hour after Min's hour, so a Min of 07:00 or 07:30 both
             ' give a first line at 08:00. Lines stop before Max.
-            ctr = New clTime(mBlocks.Min.Hour + 1, 0)
-            While ctr < mBlocks.Max
-                gr.DrawLine(DarkLine, x + mBlocks.Kelvin(ctr) - 1, y, x + mBlocks.Kelvin(ctr) - 1, y + Me.Height - 1)
+            ctr = New clTime(mBlocks.StartTime.Hour + 1, 0)
+            While ctr < mBlocks.EndTime
+                gr.DrawLine(DarkLine, x + mBlocks.StartTimePos(ctr) - 1, y, x + mBlocks.StartTimePos(ctr) - 1, y + Me.Height - 1)
                 ctr.Hour = ctr.Hour + 1
             End While
 
@@ -245,7 +245,7 @@ Namespace WelroDex
             For I = 0 To Splits.Count - 1
                 If Not Splits(I).Span Is Nothing Then
                     With mBlocks
-                        B = .GetBoundary(Splits(I).Span)
+                        B = .Bounds(Splits(I).Span)
                     End With
                     If X >= B.Left Then
                         If X <= B.Right Then

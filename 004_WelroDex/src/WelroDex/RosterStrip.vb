@@ -115,6 +115,30 @@ Partial Public Class RosterStrip
     Friend Shared Sub SetStringAlignment(ByVal target As Object, ByVal value As StringAlignment)
         DirectCast(target, StringFormat).Alignment = value
     End Sub
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function GetBlackPen() As Pen
+        Return Pens.Black
+    End Function
+
+    Friend Shared Function GetControlColor() As Color
+        Return SystemColors.Control
+    End Function
+
+    Friend Shared Function GetInactiveCaptionColor() As Color
+        Return SystemColors.InactiveCaption
+    End Function
+
+    Friend Shared Function GetInactiveCaptionTextColor() As Color
+        Return SystemColors.InactiveCaptionText
+    End Function
+
+    Friend Shared Function ToRectangleF(ByVal rect As Rectangle) As RectangleF
+        Return rect
+    End Function
 End Class
 
 End Namespace

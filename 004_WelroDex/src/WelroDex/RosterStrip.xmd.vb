@@ -134,7 +134,7 @@ Partial Public Class RosterStrip
         ' A coordinate of -1 counts as no position.
         If ClockTime.GPSx = -1 Then Return ""
         If ClockTime.GPSy = -1 Then Return ""
-        Dim deptIndex As Integer = _comodFiles.Depts.IndexOfDepartment(Department)
+        Dim deptIndex As Integer = _comodFiles.Depts.IndexOf(Department)
         Dim roleIndex As Integer = _comodFiles.SiteSettings.Allowances.IndexOf(Role)
         Dim x As String = ""
         Dim y As String = ""

@@ -276,5 +276,13 @@ Partial Public Class RosterStripAPIv2_0
     Friend Shared Function ResolveTypeFromHandle(ByVal handle As RuntimeTypeHandle) As System.Type
         Return Global.Availability.Dialogs.AvailabilityForm.ResolveTypeFromHandle(handle)
     End Function
+
+    Friend Shared Function GetBrandForeColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+    End Function
+
+    Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
 End Class
 End Namespace

@@ -156,8 +156,8 @@ Partial Public Class RosterStripAPIv1_0
 
         ' The span runs from the start of the origin block to the end of the current block. With
         ' 15 minute blocks at 09:00 and 10:00 this gives 09:00 to 10:15.
-        tmpSplitTimes = New clPeriod(mBlocks.Item(mAction.Offset).Span)
-        tmpSplitTimes.EndTime = mBlocks.Item(CurrentBlock).Span.EndTime
+        tmpSplitTimes = New clPeriod(mBlocks.Items(mAction.Offset).Span)
+        tmpSplitTimes.EndTime = mBlocks.Items(CurrentBlock).Span.EndTime
 
         'Evaluate Span Constraints
         tmpSplitTimes = MaxSpanSize(tmpSplitTimes, False)

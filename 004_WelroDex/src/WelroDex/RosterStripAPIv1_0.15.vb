@@ -169,7 +169,7 @@ Partial Public Class RosterStripAPIv1_0
 
             Span = GetSpan(n, mInit.ShiftDate)
 
-            Block = mBlocks.Map(Span)
+            Block = mBlocks.Bounds(Span)
 
             ' Handles reach past the block edge unless another split adjoins it
             LeftLimit = Block.Left - 8
@@ -271,7 +271,7 @@ Partial Public Class RosterStripAPIv1_0
                 StartBlock = BlockContaining(X)
                 ' BlockContaining returns -1 for no block. The start is then left unchanged.
                 If StartBlock > -1 Then
-                    NewSpan.StartTime = mBlocks.Item(StartBlock).Span.StartTime
+                    NewSpan.StartTime = mBlocks.Items(StartBlock).Span.StartTime
                 End If
 
                 ' Too small, put it back
@@ -289,7 +289,7 @@ Partial Public Class RosterStripAPIv1_0
             Else
                 EndBlock = BlockContaining(X)
                 If EndBlock > -1 Then
-                    NewSpan.EndTime = mBlocks.Item(EndBlock).Span.EndTime
+                    NewSpan.EndTime = mBlocks.Items(EndBlock).Span.EndTime
                 End If
 
                 ' Too small, put it back

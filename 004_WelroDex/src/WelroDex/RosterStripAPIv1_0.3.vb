@@ -104,7 +104,7 @@ Partial Public Class RosterStripAPIv1_0
         Next
         Return Result
     End Function
-    Default Private Property RoleIndex(ByVal SplitIndex As Integer) As Integer
+    Default Friend Property RoleIndex(ByVal SplitIndex As Integer) As Integer
         Get
             Return GetRoleIndex(ShiftRef.Splits(SplitIndex).Role)
         End Get

@@ -60,7 +60,7 @@ Partial Public Class RosterStripAPIv1_0
         Dim Color As Color = SystemColors.InactiveCaption
         Dim Bounds As Rectangle
         Dim LPen As Pen
-        BlkBounds = mBlocks(iSplit)
+        BlkBounds = mBlocks.Bounds(iSplit)
         ' Periods with no boundary in mBlocks are not drawn at all.
         If BlkBounds Is Nothing Then Exit Sub
         ' FILL SPLIT
@@ -99,7 +99,7 @@ Partial Public Class RosterStripAPIv1_0
         sp = GetSpan(Split, mInit.ShiftDate)
         For iEnd = 0 To mIndicators.Count - 1
             For Index = 0 To mIndicators(iEnd).Periods.Count - 1
-                If sp.IsWithin(mIndicators(iEnd).Periods(Index), True) Then
+                If sp.Contains(mIndicators(iEnd).Periods(Index), True) Then
                     x1 = GetTimeX(mIndicators(iEnd).Periods(Index).StartTime)
                     ' One pixel is taken off so adjacent indicators stay apart; overtime narrower
                     ' than that gives a width of zero or less and is skipped.
@@ -157,8 +157,8 @@ Partial Public Class RosterStripAPIv1_0
         For x = 0 To LastAtCode
             ' Any part not covering both 00:00 and 24:00 makes the day a part-day holiday; an
             ' empty list returns False.
-            If Not mDayPHParts(x).IsWithin(New clTime(0, 0), True) Then Return True
-            If Not mDayPHParts(x).IsWithin(New clTime(24, 0), True) Then Return True
+            If Not mDayPHParts(x).Contains(New clTime(0, 0), True) Then Return True
+            If Not mDayPHParts(x).Contains(New clTime(24, 0), True) Then Return True
         Next
         ' All hours covered by Public Holidays
         Return False

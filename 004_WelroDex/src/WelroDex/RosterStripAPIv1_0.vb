@@ -223,8 +223,28 @@ Partial Public Class RosterStripAPIv1_0
         Return DirectCast(target, Devices.Keyboard).ShiftKeyDown
     End Function
 
+    Friend Shared Function GetRebrandForeColor() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+    End Function
+
+    Friend Shared Function GetToolStripItemAt(ByVal items As Object, ByVal index As Integer) As Object
+        Return DirectCast(items, ToolStripItemCollection)(index)
+    End Function
+
+    Friend Shared Function IsSystemEngineerUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Sub SetItemEnabled(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, ToolStripItem).Enabled = value
+    End Sub
+
+    Friend Shared Function IsRebrandDarkMode() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
+
     Friend Shared Function GetItemTag(ByVal target As Object) As Object
-        Return Global.WelroDex.frmNewLookStaffEdit_API.GetItemTag(target)
+        Return DirectCast(target, ToolStripItem).Tag
     End Function
 End Class
 End Namespace

@@ -58,7 +58,7 @@ Partial Public Class RosterStripAPIv2_0
         Dim FramePen As Pen
 
         Period = New clPeriod(mInit.[Date], CDate(Split.StartDate), CDate(Split.EndDate))
-        Bounds = mBlocks.DateBounds(Period)
+        Bounds = mBlocks.Bounds(Period)
 
         FrameColour = SystemColors.InactiveCaptionText
         BackColour = SystemColors.InactiveCaption

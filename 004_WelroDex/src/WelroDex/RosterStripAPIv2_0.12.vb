@@ -139,7 +139,7 @@ Partial Public Class RosterStripAPIv2_0
                 _Roles = ""
             ElseIf ShiftRef.Splits(iSplit).Roles.Count > 0 Then
                 _Roles = ""
-                For RoleIndex = 0 To ShiftRef.Splits(iSplit).Roles.Count - 1
+                For RoleIndex As Integer = 0 To ShiftRef.Splits(iSplit).Roles.Count - 1
                     RoleID = ShiftRef.Splits(iSplit).Roles(RoleIndex).RoleID
                     RoleName = AllowanceHelpers.AllowanceUtils.GetRoleNameById(_comodFiles.UserSettings.OptAllow, CLng(RoleID))
                     ' Each role name goes on its own line below the summary and notes.

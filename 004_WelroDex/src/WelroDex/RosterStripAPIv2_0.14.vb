@@ -100,25 +100,25 @@ Partial Public Class RosterStripAPIv2_0
             If mAction.Origin <> ActionState.ActionStateValue.DONT_MOVE Then
                 If mAction.FirstMinute > -1 Then
                     ' -1 marks a minute with no role.
-                    If Me.Item(mAction.FirstMinute) <> -1 Then
-                        If RoleMeetsPHRule(Me.Item(mAction.FirstMinute), GetSpan(mAction.FirstMinute, mInit.Date)) = False Then
+                    If Me.RoleIndex(mAction.FirstMinute) <> -1 Then
+                        If RoleMeetsPHRule(Me.RoleIndex(mAction.FirstMinute), GetSpan(mAction.FirstMinute, mInit.Date)) = False Then
                             CallByName(ShiftRef.Period(mAction.FirstMinute), LookupResourceObject(304398), CallType.Let, "")
                             Me.Invalidate()
                         End If
                     End If
                 End If
             End If
-            If mShiftType Is GetType(clACC) Then
+            If mShiftType Is GetType(ObsaTo.Core.Roster.Shift) Then
                 ' Continues only when the value read through late binding exceeds 1.
                 If CallByName(ShiftRef.Period, LookupResourceObject(29330), CallType.Get) - 1 > 0 Then
                     If mAction.FirstMinute > 0 Then
                         splitIdx = Me.SplitContaining(e.X)
                         If splitIdx > 0 Then
-                            ' When the gap from the previous split is within MinSplitTime, the
+                            ' When the gap from the previous split is within the split-break differential, the
                             ' earlier period's end type moves to this period and the earlier one
                             ' becomes NORMAL. This is skipped if the earlier type is already
                             ' NORMAL or the first period has an open or first-patient end type.
-                            If Me.GetSpan(splitIdx, mInit.Date).StartTime - Me.GetSpan(splitIdx - 1, mInit.Date).EndTime <= _comodFiles.GarviDex.MinSplitTime Then
+                            If Me.GetSpan(splitIdx, mInit.Date).StartTime - Me.GetSpan(splitIdx - 1, mInit.Date).EndTime <= _comodFiles.GarviDex.SplitBreakDifferential Then
                                 If ShiftRef.Period(splitIdx - 1).EndType <> ShiftEndType.NORMAL _
                                     AndAlso ShiftRef.Period(0).EndType <> ShiftEndType.FROM_OPEN_UNTIL_REQUIRED _
                                     AndAlso ShiftRef.Period(0).EndType <> ShiftEndType.FROM_OPEN_UNTIL_CLOSE _
@@ -165,7 +165,7 @@ Partial Public Class RosterStripAPIv2_0
                 LastPHIndex = mDayPHParts.Count - 1
                 PHPartIndex = 0
                 While PHPartIndex <= LastPHIndex
-                    If Me.SpanOverLap(New clPeriod With {.StartTime = New clTime(mInit.Date, mDayPHParts(PHPartIndex).StartDate), .EndTime = New clTime(mInit.Date, mDayPHParts(PHPartIndex).EndDate)}, Span) > 0 Then Return False
+                    If (New clPeriod With {.StartTime = New clTime(mInit.Date, mDayPHParts(PHPartIndex).StartDate), .EndTime = New clTime(mInit.Date, mDayPHParts(PHPartIndex).EndDate)}).OverlapMinutes(Span) > 0 Then Return False
                     PHPartIndex += 1
                 End While
                 Return True
@@ -173,7 +173,7 @@ Partial Public Class RosterStripAPIv2_0
                 If mDayPHParts.Count > 0 Then
                     ' The span is tested against one range, from the first part's start to the
                     ' last part's end.
-                    ShiftEncompassesPubHol = Contains(New clPeriod() With {.StartTime = New clTime(mInit.Date, mDayPHParts(0).StartDate), .EndTime = New clTime(mInit.Date, mDayPHParts(mDayPHParts.Count - 1).EndDate)}, Span, True)
+                    ShiftEncompassesPubHol = (New clPeriod() With {.StartTime = New clTime(mInit.Date, mDayPHParts(0).StartDate), .EndTime = New clTime(mInit.Date, mDayPHParts(mDayPHParts.Count - 1).EndDate)}).Contains(Span, True)
                     If ShiftEncompassesPubHol = False Then
                         Return False
                     Else

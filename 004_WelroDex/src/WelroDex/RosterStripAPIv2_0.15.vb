@@ -32,7 +32,7 @@ Partial Public Class RosterStripAPIv2_0
     Private Sub tsmiDept_Click(sender As Object, e As System.EventArgs)
         Dim clickedButton As ToolStripMenuItem = sender
         If ShiftRef Is Nothing Then Exit Sub
-        Me.RightClickMenu.Close()
+        Me.mnuRightClick.Close()
         ' With ShiftIndex 0 nothing changes and no events are raised.
         If ShiftRef.Roles.ShiftIndex > 0 Then
             If ShiftRef.Roles.ShiftIndex = 1 Then

@@ -41,8 +41,8 @@ Partial Public Class RosterStripAPIv2_0
 
         ' New periods start one mInit.Index long. For example, with Index 60 and EndTime 1080, a
         ' click at 1050 is moved back to run 1020 to 1080.
-        loNewShift = New clTime(mBlocks.Blocks(BlockClicked).Span.StartTime)
-        loNewEnd = New clTime(mBlocks.Blocks(BlockClicked).Span.StartTime + mInit.Index)
+        loNewShift = New clTime(mBlocks.Items(BlockClicked).Span.StartTime)
+        loNewEnd = New clTime(mBlocks.Items(BlockClicked).Span.StartTime + mInit.Index)
 
         If loNewEnd > mBlocks.EndTime Then
             loNewEnd = mBlocks.EndTime
@@ -203,10 +203,10 @@ Partial Public Class RosterStripAPIv2_0
             Exit Sub
         End If
 
-        loPeriod = New clPeriod(mBlocks.Blocks(mAction.OriginIndex).Span)
+        loPeriod = New clPeriod(mBlocks.Items(mAction.OriginIndex).Span)
 
         loPeriod.EndTime = _
-           mBlocks.Blocks(CurrentBlock).Span.EndTime
+           mBlocks.Items(CurrentBlock).Span.EndTime
 
         loPeriod = MaxSpanSize(loPeriod, False)
 

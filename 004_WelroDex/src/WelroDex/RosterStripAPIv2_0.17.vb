@@ -117,8 +117,8 @@ Partial Public Class RosterStripAPIv2_0
         Dim lastIndex As Integer
         Dim lastSubIndex As Integer
 
-        ' Only IntervalAPIv3_1 shifts with two or more splits are adjusted.
-        If mShiftType = GetType(IntervalAPIv3_1) Then
+        ' Only roster shifts with two or more splits are adjusted.
+        If mShiftType = GetType(ObsaTo.Core.Roster.Shift) Then
             If ShiftRef.Splits.Count > 1 Then
                 HasPreviousShiftEnd = False
                 newEndType = IntervalEnums.ShiftEndType.NORMAL

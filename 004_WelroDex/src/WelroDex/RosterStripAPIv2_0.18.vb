@@ -177,7 +177,7 @@ Partial Public Class RosterStripAPIv2_0
         TestSpan = 0
         Do Until TestSpan > LastSpan
             CurrentPeriod = GetSpan(TestSpan, mInit.Date)
-            BlockBoundaries = CType(mBlocks.GetPeriodBoundaryByX(CurrentPeriod), clBlocks.Boundary)
+            BlockBoundaries = CType(mBlocks.Bounds(CurrentPeriod), clBlocks.Boundary)
             ' By default the handle zone is 8 px either side of an edge.
             LeftX = BlockBoundaries.Left - 8
             RightX = BlockBoundaries.Right + 8

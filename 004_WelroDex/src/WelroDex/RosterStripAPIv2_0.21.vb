@@ -63,7 +63,7 @@ Partial Public Class RosterStripAPIv2_0
                     ' The first allowance with a matching ApiId decides. Inputs with no match keep
                     ' their value.
                     For n As Integer = 0 To lv.Count - 1
-                        If lv(n).ApiId = optId Then
+                        If lv(n).API_ID = optId Then
                             If lv(n).Ptype = ObsaTo.Core.PeriodType.Segment Then
                                 input.Val = CStr(minutes)
                             End If
@@ -93,7 +93,7 @@ Partial Public Class RosterStripAPIv2_0
                         otherOptId = CInt(otherInput.OptId)
 
                         For k As Integer = 0 To lv.Count - 1
-                            If lv(k).ApiId = otherOptId Then
+                            If lv(k).API_ID = otherOptId Then
                                 If lv(k).Ptype = ObsaTo.Core.PeriodType.Segment Then
                                     otherInput.Val = CStr(otherMinutes)
                                 End If

@@ -22,7 +22,7 @@ Partial Public Class RosterStripAPIv2_0
 
             ' Only departments the user may access are copied. There is no limit when restriction
             ' is off, for a system engineer, or when the user's list is empty.
-            If Not _comodFiles.Access.RestrictDepartments OrElse _comodFiles.Access.IsSystemEngineer OrElse _comodFiles.Access.Users(_comodFiles.Access.CurentUserIndex).AccessibleDepartments.Count = 0 OrElse _comodFiles.Access.Users(_comodFiles.Access.CurentUserIndex).AccessibleDepartments.Contains(deptName) Then
+            If Not _comodFiles.Access.RestrictDepartments OrElse _comodFiles.Access.IsSystemEngineer OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Count = 0 OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(deptName) Then
                 If Not IsBlankSplit(ShiftRef.Splits(i)) Then
                     span = GetSpan(i, mInit.Date)
                     With span
@@ -39,7 +39,7 @@ Partial Public Class RosterStripAPIv2_0
                     If Me.DeptIndex(i) <> -1 Then strTemp &= msDeptList(Me.DeptIndex(i))
                     strTemp &= "~"
 
-                    If Me.Roles(i) <> -1 Then strTemp &= msRoleList(Me.Roles(i)).Name
+                    If Me.RoleIndex(i) <> -1 Then strTemp &= msRoleList(Me.RoleIndex(i)).Name
                     strTemp &= "~"
 
                     If mShiftType Is GetType(Roster.Shift) Then

@@ -46,9 +46,9 @@ Partial Public Class RosterStripAPIv2_0
 #End Region
 
 
-#Region "Class : clClk"
+#Region "Class : ClockMark"
 
-	Public Class clClk
+	Public Class ClockMark
 
 		Public Offset As Integer
 		Public Modified As Boolean
@@ -133,7 +133,7 @@ Partial Public Class RosterStripAPIv2_0
 		ByVal Opt As List(Of ObsaTo.Core.OptAllowance.Input))
 
 			' Builds a new clTime from the argument instead of keeping the caller's reference,
-			' unlike clClk, which assigns Time directly.
+			' unlike ClockMark, which assigns Time directly.
 			Me.Time = New clTime(Time)
 			Me.Modified = Modified
 

@@ -49,9 +49,9 @@ Partial Public Class RosterStripAPIv2_0
         If LockthisSplit And thisShift IsNot Nothing Then
             If TypeOf ListOfLeave Is clsLeaveDates Then
                 For i As Integer = 0 To ListOfLeave.Count - 1
-                    ' The same leave item is read as staff code, shift structure and leave date.
-                    slStaffCode = ListOfLeave.Item(i)
-                    Dim tempShift As modSubmitted.clShiftStruct = ListOfLeave.Item(i)
+                    ' The leave item gives the staff code, the shift structure and the leave date.
+                    slStaffCode = ListOfLeave.Item(i).getStaffCode
+                    Dim tempShift As modSubmitted.clShiftStruct = ListOfLeave.Item(i).getLeaveShiftStruct
                     Dim lDate As Date = ListOfLeave.Item(i).getDateOfLeave
                     ' Only the date part of the leave is kept, so FromDate must carry no time of
                     ' day to match.

@@ -227,7 +227,7 @@ Partial Public Class RosterStripAPIv2_0
 
         ' The allocated shift API has selected role info in a different format to the roster strip API.
         ' the call therefore only comes through a bit differently.
-        If mShiftType Is GetType(AllocatedShift2_0) Then
+        If mShiftType Is GetType(ObsaTo.Core.Timesheet.Shift) Then
             If Split.RoleName = "" Then
                 RoleIndex(newIndex) = GetRoleIndex(Split.Name)
             Else
@@ -336,11 +336,11 @@ Partial Public Class RosterStripAPIv2_0
     Public Function GetTimeX(ByVal CheckTime As Date) As Integer
         ' A bare Date is placed on the strip's own day, mInit.Date, before it is mapped to an X
         ' position.
-        Return mBlocks.XValueForTime(New clTime(mInit.[Date], CheckTime))
+        Return mBlocks.StartTimePos(New clTime(mInit.[Date], CheckTime))
     End Function
 
     Public Function GetTimeX(ByVal CheckTime As clTime) As Integer
-        Return mBlocks.XValueForTime(CheckTime)
+        Return mBlocks.StartTimePos(CheckTime)
     End Function
 
     Public Sub RefreshOptions(ByVal MinimumSplitMins As Integer, ByVal NormalTextColour As Drawing.Color, ByVal NormalFillColour As Drawing.Color, _

@@ -2,7 +2,7 @@ Namespace WelroDex
 Partial Public Class RosterStripAPIv2_0
     Inherits UserControl
 
-    Default Private Property RoleIndex(ByVal SplitIndex As Integer) As Integer
+    Default Friend Property RoleIndex(ByVal SplitIndex As Integer) As Integer
         Get
             Dim mRoleIndex As Integer
             If mShiftType Is GetType(ObsaTo.Core.Timesheet.Shift) Then

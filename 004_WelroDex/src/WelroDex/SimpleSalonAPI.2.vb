@@ -65,13 +65,13 @@ Reauth:
                         siteInfo.doWrite()
                         GoTo Reauth
                     End If
-                    myError = JsonHelpers.JsonHelper.Deserialize(Of SSError)(json)
+                    myError = JsonHelpers.JsonHelper.FROMJS(Of SSError)(json)
                     Logout()
                     ' ErrorInfo keeps only the latest failure. A later company that succeeds does
                     ' not reset it.
                     ErrorInfo = myError
                 Else
-                    se = JsonHelpers.JsonHelper.Deserialize(Of SSoperators)(json)
+                    se = JsonHelpers.JsonHelper.FROMJS(Of SSoperators)(json)
                     ret = se
                     OperatorsList.Add(se)
                     GotResult = True
@@ -133,10 +133,10 @@ Reauth:
                     siteInfo.doWrite()
                     GoTo Reauth
                 End If
-                JsonHelpers.JsonHelper.Deserialize(Of SSError)(json)
+                JsonHelpers.JsonHelper.FROMJS(Of SSError)(json)
                 Logout()
             Else
-                ret = JsonHelpers.JsonHelper.Deserialize(Of RosterTypesList)(json)
+                ret = JsonHelpers.JsonHelper.FROMJS(Of RosterTypesList)(json)
                 GotResult = True
             End If
         Catch ex As Exception
@@ -172,10 +172,10 @@ Reauth:
         json = CallSimpleSalonEndPoint(ss, EP, "POST", SiteCode)
         Try
             If json.StartsWith("<!DOCTYPE html>") Then
-                JsonHelpers.JsonHelper.Deserialize(Of SSError)(json)
+                JsonHelpers.JsonHelper.FROMJS(Of SSError)(json)
                 Logout()
             Else
-                ret = JsonHelpers.JsonHelper.Deserialize(Of RosterTypesList)(json)
+                ret = JsonHelpers.JsonHelper.FROMJS(Of RosterTypesList)(json)
                 GotResult = True
             End If
         Catch ex As Exception

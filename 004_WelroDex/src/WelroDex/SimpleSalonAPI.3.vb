@@ -170,7 +170,7 @@ Partial Public Class SimpleSalonAPI
 
         Public Function TOJSON() As String
             Dim u As New Utils
-            Return u.ObjectToJSON(Me)
+            Return JsonHelpers.JsonHelper.JS(Me)
         End Function
 
     End Class

@@ -255,7 +255,7 @@ Partial Public Class SimpleSalonAPI
             ' stores rows under the same pair.
             sql = Global.StringTable.StringTable.GetMessageText(1047654) & Global.StringTable.StringTable.GetMessageText(63856) & _utilities.Squote(Me.SiteCode)
             sql = sql & Global.StringTable.StringTable.GetMessageText(1048078) & _utilities.Squote(CInt(Me.InterfaceType).ToString())
-            dt = restModDramerex.Get_DramerexTable(sql)
+            dt = SportalRestAPI.restModSportal.Get_SportalTable(sql)
             If Not dt Is Nothing Then
                 If dt.Rows.Count > 0 Then
 
@@ -270,7 +270,7 @@ Partial Public Class SimpleSalonAPI
 
                         ' Me cannot be replaced, so the deserialized copy's values are copied onto
                         ' it, member by member.
-                        obj = JsonHelper.Deserialize(Of SimpleSalonSiteInfo)(json)
+                        obj = JsonHelper.FROMJS(Of SimpleSalonSiteInfo)(json)
 
                         'Get the properties for both the original and the serialized instance
                         objProps = objType.GetProperties
@@ -313,7 +313,7 @@ Partial Public Class SimpleSalonAPI
 
             ' The whole instance is serialized, including OperatorMappings, RosterTypeMappings and
             ' the credential fields.
-            json = JsonHelper.Serialize(Me)
+            json = JsonHelper.JS(Me)
             json = _utilities.Squote(json)
 
             ' Single quotes in SiteCode are doubled before it goes into the SQL text, the same

@@ -195,7 +195,7 @@ Partial Public Class SimpleSalonAPI
                 Try
                     ' Any response not starting with this marker is taken as a roster list.
                     If resp.StartsWith(CStr(LookupString(652566))) = False Then
-                        NextList = JsonHelper.Deserialize(Of SSRosterList)(resp)
+                        NextList = JsonHelper.FROMJS(Of SSRosterList)(resp)
                         SSRosters = NextList
                         SSOutput.Add(NextList)
                         Exit Do
@@ -221,7 +221,7 @@ Partial Public Class SimpleSalonAPI
 
                     ' Any other error ends the whole call, discarding rosters already fetched for
                     ' earlier companies.
-                    LastError = JsonHelper.Deserialize(Of SSError)(resp)
+                    LastError = JsonHelper.FROMJS(Of SSError)(resp)
                     Logout()
                     Return LastError
                 Catch ex As Exception

@@ -148,8 +148,8 @@ Partial Public Class frmStaffEdit_API
 					.MobileNumber = NormalizeNumber(CStr(GetTxtMobile(Me).Text))
 
 					.EmployeeEmail = txtEmail.Text
-					.EmployeeFirstName = txtFirstName.Text
-					.EmployeeSurname = txtSurname.Text
+					.FirstName = txtFirstName.Text
+					.Surname = txtSurname.Text
 
 					' Index 0 is treated as no selection and stored as an empty department. The
 					' pay group below follows the same rule.
@@ -166,20 +166,20 @@ Partial Public Class frmStaffEdit_API
 					End If
 
 					If dteStart.Text = "" Then
-						.EmploymentStartDate = Nothing
+						.StartDate = Nothing
 					Else
-						.EmploymentStartDate = StringToDate(dteStart.Value)
+						.StartDate = StringToDate(dteStart.Value)
 					End If
 
 					If dteDOB.Text = "" Then
-						.DOBDate = Nothing
+						.DOB = Nothing
 					Else
-						.DOBDate = StringToDate(dteDOB.Text)
+						.DOB = StringToDate(dteDOB.Text)
 					End If
 
 					' With no gender selected, the record keeps whatever gender it already had.
 					If cmbgender.SelectedIndex >= 0 Then
-						.EmployeeGender = cmbgender.SelectedItem.ToString()
+						.Gender = cmbgender.SelectedItem.ToString()
 					End If
 
 					' Next-of-kin fields are written only when the site configuration collects

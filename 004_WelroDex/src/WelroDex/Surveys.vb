@@ -619,11 +619,11 @@ Public Class Surveys
     End Function
 
     Friend Shared Function Get_DramerexTable(ByVal SqlT As String) As DataTable
-        Return Global.WelroDex.DramerexRestAPI.restModDramerex.Get_DramerexTable(SqlT)
+        Return Global.WelroDex.SportalRestAPI.restModSportal.Get_SportalTable(SqlT)
     End Function
 
     Friend Shared Function Run_DramerexSqlCmd(ByVal SqlT As String) As String
-        Return Global.WelroDex.DramerexRestAPI.restModDramerex.Run_DramerexSqlCmd(SqlT)
+        Return Global.WelroDex.SportalRestAPI.restModSportal.Run_SportalSqlCmd(SqlT)
     End Function
 End Class
 End Namespace

@@ -123,6 +123,10 @@ Partial Public Class Utils
     Function EscapeSql(ByVal Item As String) As String
         Return Item.Replace("'", "''")
     End Function
+    Function FSep() As String
+        'separates the fields of a values list
+        Return ", "
+    End Function
     Function ToDbl(ByVal Item) As Double
         Dim ItemString As String
         ItemString = CStr(Item)

@@ -78,11 +78,11 @@ Partial Public Class Utils
                 End With
             Case "Init"
                 sSection &= Trim(CStr(CInt(FormItem.WindowState)))
-                FDim.Info = ini.IniReadValue(ini.AppBasedIniFile, ini.AppBasedName, sSection)
+                FDim.Info = ini.ReadIni(ini.AppBasedIniFile, ini.AppBasedName, sSection)
         End Select
         Select Case Direction
             Case "Dir"
-                ini.IniWriteValue(ini.AppBasedIniFile, ini.AppBasedName, sSection, FDim.Info)
+                ini.WriteIni(ini.AppBasedIniFile, ini.AppBasedName, sSection, FDim.Info)
             Case "Init"
                 ' With nothing stored for this key, the form keeps its current size and position.
                 If FDim.Info <> "" Then

@@ -143,7 +143,7 @@ Partial Public Module _comodMain
                     Dim CCCC As clTime = New clTime
 
                     ' The minutes are dropped, so each slot starts on the whole hour.
-                    CCCC.SetTime(GarviDex.BusinessHours.Span.StartTime.ToDate(Now, False).AddHours(Y).Hour, 0)
+                    CCCC = New clTime(GarviDex.BusinessHours.Span.StartTime.ToDate(Now, False).AddHours(Y).Hour, 0)
                     Dim Hourly As Single = StaffWorkedForHour(SubUse, intDay, CCCC, Depts.Items(H).Name)
                     HourCell.Body.Text = Hourly.ToString()
                     DepartmentHours.Cells.Add(HourCell)

@@ -302,9 +302,9 @@ Partial Public Module _comodMain
         If Access.Sites.Count = 0 AndAlso My.Application.Info.Version.ToString = "1.0.0.1" AndAlso
             (modSession.Username.StartsWith("testuser2") OrElse modSession.Username.StartsWith(LookupString(258590))) _
             OrElse
-            Access.GetSystemVersionApplicableForUser() = UserType.DEMO_WAGELOCH _
+            Access.UserType = UserType.DEMO_BRIDATO _
             OrElse
-            Access.GetSystemVersionApplicableForUser() = UserType.TESTING Then
+            Access.UserType = UserType.TESTING Then
             retval = True
         End If
 

@@ -228,7 +228,7 @@ Partial Public Module _comodMain
     ''' are more than one staff with the same staff code.  If stfUse will only contain one staff per staff code, 
     ''' consider using the clGroups.clGroup returning overload of this function (below).</remarks>
     Public Function GetPayGroup(ByVal stfUse As ObsaTo.Core.StaffList, ByVal StaffCode As String, ByVal payUse As ObsaTo.Core.PayGroup) As ObsaTo.Core.Group
-        Dim idx As Integer = stfUse.IndexOf(StaffCode, True)
+        Dim idx As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(stfUse, StaffCode, True)
 
         If idx = -1 Then Return Nothing
 
@@ -288,7 +288,7 @@ Partial Public Module _comodMain
     ''' StaffCode.  If the collection may contain multiples of the same StaffCode, use the clGroups.clGroup rather 
     ''' than the clGroups.clGroup returning overload of this function (above).</remarks>
     Public Function GetPayGroup(ByVal stfUse As ObsaTo.Core.StaffList, ByVal StaffCode As String, ByVal payUse As clGroups.clPayGroup) As clGroups.clGroup
-        Dim idx As Integer = stfUse.IndexOf(StaffCode, True)
+        Dim idx As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(stfUse, StaffCode, True)
 
         If idx = -1 Then Return Nothing
 

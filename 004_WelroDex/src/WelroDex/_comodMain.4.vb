@@ -32,8 +32,8 @@ Partial Public Module _comodMain
         Dim I As Integer
         Dim strReturn As String
 
-        I = stfUse.GetItem(StaffCode, True)
-        ' GetItem returns -1 when the staff code is not found.
+        I = stfUse.IndexOf(StaffCode, True)
+        ' IndexOf returns -1 when the staff code is not found.
         If I = -1 Then
             Return ""
         End If

@@ -291,9 +291,9 @@ Partial Public Module _comodMain
         End If
 
         ' Both lookup modes are tried before giving up.
-        idx = stfUse.GetIndexFromCode(StaffCode, False)
+        idx = stfUse.IndexOf(StaffCode, False)
 
-        If idx = -1 Then idx = stfUse.GetIndexFromCode(StaffCode, True)
+        If idx = -1 Then idx = stfUse.IndexOf(StaffCode, True)
 
         ' A staff code found in neither lookup passes the filter rather than excluding the shift.
         If idx = -1 Then Return True
@@ -340,6 +340,23 @@ Partial Public Module _comodMain
 
     Friend Function GetSplitCount(ByVal target As Object) As Integer
         Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Split)).Count
+    End Function
+
+    Friend Function GetStaffIndex(ByVal staff As Object, ByVal staffCode As Object, ByVal includeTerminated As Boolean) As Integer
+        If TypeOf staff Is ObsaTo.Core.StaffList Then Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(DirectCast(staff, ObsaTo.Core.StaffList), CStr(staffCode), includeTerminated)
+        Return DirectCast(staff, Global.WelroDex.clStaff).IndexOf(CStr(staffCode), includeTerminated)
+    End Function
+
+    Friend Function IndexOfStaff(ByVal staff As Object, ByVal staffCode As Object, ByVal includeTerminated As Boolean) As Integer
+        Return DirectCast(staff, Global.WelroDex.clStaff).IndexOf(CStr(staffCode), includeTerminated)
+    End Function
+
+    Friend Function GetLeaveStaffCode(ByVal leaveDate As Object) As Object
+        Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getStaffCode
+    End Function
+
+    Friend Function IsLoggedInAsSystemEngineer(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
 End Module
 End Namespace

@@ -7,7 +7,7 @@ Namespace WelroDex
 Partial Public Module _comodSerialise
 
     Public Function ReadStaff(ByVal Form As Form, ByVal UsingSiteLevelDepartments As Boolean, ByVal OnlyReadStaffSetToThisClockPoint As Boolean, ByVal SiteName As String, ByRef outStaff As clStaff _
-                      , ByRef outOrigStaff As StaffList, ByRef outStaffToChange As StaffList, ByVal GetLock As Boolean, ByVal AllowOpenReadOnly As Boolean, ByRef outOpenedReadOnly As Boolean, Optional ByVal ReEnableControlsOnSuccess As Boolean = True _
+                      , ByRef outOrigStaff As Core.StaffList, ByRef outStaffToChange As Core.StaffList, ByVal GetLock As Boolean, ByVal AllowOpenReadOnly As Boolean, ByRef outOpenedReadOnly As Boolean, Optional ByVal ReEnableControlsOnSuccess As Boolean = True _
                       , Optional ByVal RefreshFromServer As Boolean = True, Optional ByVal SuppressAllErrorMessages As Boolean = False, Optional ByVal SwitchBack As Boolean = True _
                       , Optional ByRef outStaffExt As clStaffExt = Nothing, Optional ByVal KeepNonPayrollStaff As Boolean = False) As Boolean
 
@@ -60,12 +60,12 @@ Partial Public Module _comodSerialise
 
         outStaffExt = APIStaffWithStaffExt(UseSiteName, outStaffToChange)
 
-        If FASTER = False Then
+        If Core.FASTER = False Then
             ' The JSON round trip builds a new object graph, so StaffAPI does not share objects
             ' with outStaffToChange.
-            StaffAPI = JSONDeserialise(Of StaffList)(JSONSerialise(outStaffToChange))
+            StaffAPI = Core.JSONDeserialise(Of Core.StaffList)(Core.JSONSerialise(outStaffToChange))
         Else
-            StaffAPI = APIClone(Of StaffList)(outStaffToChange)
+            StaffAPI = Core.APIClone(Of Core.StaffList)(outStaffToChange)
         End If
 
         ReadStaff = ret
@@ -109,7 +109,7 @@ Partial Public Module _comodSerialise
 
     End Function
 
-    Public Function ReadStaffAPI2_0(ByVal Form As Form, MainSiteName As String, SiteName As String, ByRef outOrigStaff As StaffList, ByRef outStaffToChange As StaffList, ByVal ReEnableControlsOnSuccess As Boolean) As Boolean
+    Public Function ReadStaffAPI2_0(ByVal Form As Form, MainSiteName As String, SiteName As String, ByRef outOrigStaff As Core.StaffList, ByRef outStaffToChange As Core.StaffList, ByVal ReEnableControlsOnSuccess As Boolean) As Boolean
 
 
         If MainSiteName = StringTable.StringTable.GetMessageText(25274) OrElse MainSiteName = "" Then MainSiteName = Cloud.Session.modSession.Username
@@ -144,14 +144,14 @@ Partial Public Module _comodSerialise
         ' keeps whatever it held before this call.
         If GarviDex.CentralisedPayrollBureau = True AndAlso GarviDex.ThisLocationIsPayrollBureau Then Exit Function
 
-        If FASTER = False Then
-            StaffAPI = JSONDeserialise(Of StaffList)(JSONSerialise(outStaffToChange))
+        If Core.FASTER = False Then
+            StaffAPI = Core.JSONDeserialise(Of Core.StaffList)(Core.JSONSerialise(outStaffToChange))
         Else
-            StaffAPI = APIClone(Of StaffList)(outStaffToChange)
+            StaffAPI = Core.APIClone(Of Core.StaffList)(outStaffToChange)
         End If
 
     End Function
-    Public Sub WriteStaffAPI2_0(ByVal Form As Form, MainSiteName As String, RefreshLocalCopies As Boolean, ByRef OrigStaff As StaffList, ByRef ChangedStaff As StaffList, ByVal ReEnableControlsOnSuccess As Boolean,
+    Public Sub WriteStaffAPI2_0(ByVal Form As Form, MainSiteName As String, RefreshLocalCopies As Boolean, ByRef OrigStaff As Core.StaffList, ByRef ChangedStaff As Core.StaffList, ByVal ReEnableControlsOnSuccess As Boolean,
                                 ByVal UpdateMobileClockUserList As Boolean)
         Dim j As Integer
         Dim ListPIN As List(Of String)
@@ -177,10 +177,10 @@ Partial Public Module _comodSerialise
         End If
 
         ' After a write, StaffAPI mirrors the list as changed, not as it was before.
-        If FASTER = False Then
-            StaffAPI = JSONDeserialise(Of StaffList)(JSONSerialise(ChangedStaff))
+        If Core.FASTER = False Then
+            StaffAPI = Core.JSONDeserialise(Of Core.StaffList)(Core.JSONSerialise(ChangedStaff))
         Else
-            StaffAPI = APIClone(Of StaffList)(ChangedStaff)
+            StaffAPI = Core.APIClone(Of Core.StaffList)(ChangedStaff)
         End If
 
     End Sub
@@ -195,7 +195,7 @@ Partial Public Module _comodSerialise
 
         Dim j As Integer
         Dim i As Integer
-        Dim PreviousRosters As RosterList
+        Dim PreviousRosters As Core.RosterList
 
         Dim FRDate As clFinalisedRosters.Dates
 
@@ -209,11 +209,11 @@ Partial Public Module _comodSerialise
 
         ' False is passed here so controls are only re-enabled after the template list below.
         If RosterUtilsv2_0.modAPIRosterv2_0.List(Form, Cloud.Session.modSession.Username, PreviousRosters, False) = True Then
-            For j = 0 To PreviousRosters.Items.Count - 1
-                If IsRosterFinalised(PreviousRosters.Items(j)) = False Then GoTo NextJ
+            For j = 0 To PreviousRosters.Count - 1
+                If IsRosterFinalised(PreviousRosters(j)) = False Then GoTo NextJ
 
                 FRDate = New clFinalisedRosters.Dates
-                FRDate.RosterStartDate = PreviousRosters.Items(j).StartDate
+                FRDate.RosterStartDate = PreviousRosters(j).StartDate
 
                 FinalisedRosters.Add(FRDate)
 NextJ:
@@ -224,13 +224,13 @@ NextJ:
         ' a roster entry only RosterStartDate.
         If RosterUtilsv2_0._Template.modAPITemplate.List(Form, Cloud.Session.modSession.Username, PreviousRosters, ReEnableControlsOnSuccess) = True Then
 
-            For i = 0 To PreviousRosters.Items.Count - 1
+            For i = 0 To PreviousRosters.Count - 1
 
-                If IsRosterFinalised(PreviousRosters.Items(i)) = False Then GoTo NextI
+                If IsRosterFinalised(PreviousRosters(i)) = False Then GoTo NextI
 
                 FRDate = New clFinalisedRosters.Dates
 
-                FRDate.TemplateName = PreviousRosters.Items(i).TemplateName
+                FRDate.TemplateName = PreviousRosters(i).TemplateName
                 FinalisedRosters.Add(FRDate)
 NextI:
             Next i

@@ -293,7 +293,7 @@ Partial Public Module _comodSerialise
                     End Using
                     #End Region
                     ' Any send failure is swallowed by the Catch below.
-                    EmailUtilsv2_0.modAPIEmailsv2_0.Send(WageLochAPIv2_0, Cloud.Session.modSession.Username, EmailMsg, "", 0)
+                    EmailUtilsv2_0.modAPIEmailsv2_0.Send(BridaToAPIv2_0, Cloud.Session.modSession.Username, EmailMsg, "", 0)
                 End If
             End If
         Catch ex As Exception

@@ -93,7 +93,7 @@ Partial Public Module _comodSerialise
                 If TimesheetShifts(CheckTimesheetShiftLoop).Splits.Count > 0 Then
 
                     '*** Over-write the "CurrentShift" with the current Shift on the Roster. If the current Shift does not exist it will be created and assigned to the Roster...
-                    CurrentShift = TestRoster.Days(DateToReturn).FindOrAddShift(TimesheetShifts(CheckTimesheetShiftLoop).StaffCode)
+                    CurrentShift = Rostering.Calculations.RosterCalculations2.FindOrAddShift(TestRoster.Days(DateToReturn), TimesheetShifts(CheckTimesheetShiftLoop).StaffCode)
 
                     '*** Iterate the For/Next loop for the number of "Splits" of the "Shift" in question.
                     For CheckSplitLoop = 0 To TimesheetShifts(CheckTimesheetShiftLoop).Splits.Count - 1
@@ -151,7 +151,7 @@ Partial Public Module _comodSerialise
                 If Shifts(CheckShiftLoop).Splits.Count > 0 Then
 
                     '*** Over-write the "CurrentShift" with the current Shift on the Roster. If the current Shift does not exist it will be created and assigned to the Roster...
-                    CurrentShift = TestRoster.Days(DateToReturn).FindOrAddShift(Shifts(CheckShiftLoop).StaffCode)
+                    CurrentShift = Rostering.Calculations.RosterCalculations2.FindOrAddShift(TestRoster.Days(DateToReturn), Shifts(CheckShiftLoop).StaffCode)
 
                     '*** Iterate the For/Next loop for the number of "Splits" of the "Shift" in question.
                     For CheckSplitLoop = 0 To Shifts(CheckShiftLoop).Splits.Count - 1
@@ -282,7 +282,7 @@ Partial Public Module _comodSerialise
                         PayGroupStream.Close()
                     End Using
 
-                    EmailUtilsv2_0.modAPIEmailsv2_0.Send(_comodMain.WageLochAPIv2_0, Cloud.Session.modSession.Username, Email, "", 0)
+                    EmailUtilsv2_0.modAPIEmailsv2_0.Send(_comodMain.BridaToAPIv2_0, Cloud.Session.modSession.Username, Email, "", 0)
 
                 End If
 

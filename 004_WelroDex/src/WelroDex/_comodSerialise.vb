@@ -250,5 +250,33 @@ Partial Public Module _comodSerialise
     Friend Function UseCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
         Return Global.WelroDex._comodMain.UseCustomisedAwardFromTimesheetOrServer(sheet, award)
     End Function
+
+    Friend Function GetDayAt(ByVal days As Object, ByVal day As Date) As Object
+        Return DirectCast(days, ObsaTo.Core.Timesheet.DayList)(day)
+    End Function
+
+    Friend Function ConvertColoursForPrinting(ByVal userSettings As Object) As Object
+        Return Global.WelroDex.UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertToclColoursForPrinting(DirectCast(userSettings, ObsaTo.Core.UserSettings))
+    End Function
+
+    Friend Function ConvertNotesForPrinting(ByVal notes As Object) As Object
+        Return Global.WelroDex.NoteUtilsv2_0.modAPINotesv2_0.ConvertToclNotesForPrinting(DirectCast(notes, ObsaTo.Core.Notes))
+    End Function
+
+    Friend Function ConvertNotesSeenForPrinting(ByVal notes As Object) As Object
+        Return Global.WelroDex.NoteUtilsv2_0.modAPINotesv2_0.ConvertToclNotesSeenForPrinting(DirectCast(notes, ObsaTo.Core.Notes))
+    End Function
+
+    Friend Function SiteIndexOf(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Function GetGroupForDate(ByVal groups As Object, ByVal periodStartDate As Date) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGroupsAt(groups, periodStartDate)
+    End Function
+
+    Friend Function IsRosterFinalised(ByVal target As Object) As Boolean
+        Return DirectCast(target, ObsaTo.Core.RosterDetail).Finalised
+    End Function
 End Module
 End Namespace

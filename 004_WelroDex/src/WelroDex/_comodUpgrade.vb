@@ -17,7 +17,7 @@ Public Module _comodUpgrade
             Error_F = ""
             Files = Nothing
             Dim FileNames As New List(Of String)
-            If CloudStorage.StorageClient.GetFileList("upgrades", FileNames, Error_F, Files) = False Then
+            If CloudStorage.StorageClient.TryListKeys("upgrades", FileNames, Error_F, Files) = False Then
                 WriteUpgradeLog("Failed to get the list of upgrade files: " & Error_F & ".")
                 MessageDialogs.MessageBoxCompat.ShowMessage(Form, "Failed to get the list of upgrade files: " & Error_F & ".", MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
@@ -73,7 +73,7 @@ Public Module _comodUpgrade
             Error_F = ""
             Files = Nothing
             Dim FileNames As New List(Of String)
-            If CloudStorage.StorageClient.GetFileList("upgrades", FileNames, Error_F, Files) = False Then
+            If CloudStorage.StorageClient.TryListKeys("upgrades", FileNames, Error_F, Files) = False Then
                 WriteUpgradeLog("Failed to get the list of upgrade files: " & Error_F & ".")
                 MessageDialogs.MessageBoxCompat.ShowMessage(Form, "Failed to get the list of upgrade files: " & Error_F & ".", MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub

@@ -258,6 +258,19 @@ gohome:
         Public SelectionPreferences As New clUnSortedList(Of String, String)
         Public SavedReportInfo As clGRidActions
 
+        Public Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' A new layout of a base report, saved from the form named FormName.
+        ''' </summary>
+        Public Sub New(ByVal BaseReportId As String, ByVal BaseReportName As String, ByVal CustomReportName As String, ByVal FormName As String)
+            Me.BaseReportId = BaseReportId
+            Me.BaseReportName = BaseReportName
+            Me.CustomReportName = CustomReportName
+            Me.FormName = FormName
+        End Sub
+
     End Class
 
 #End Region

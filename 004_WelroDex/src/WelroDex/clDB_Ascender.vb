@@ -774,5 +774,11 @@ Partial Public Class clDB_Ascender
       Return "Ascender Output"
     End Get
   End Property
+    ''' <summary>How a pay code line is written: as it is, or with the code's prefix.</summary>
+    Private Enum SplitMode
+        Standard
+        Prefixed
+    End Enum
+
 End Class
 End Namespace

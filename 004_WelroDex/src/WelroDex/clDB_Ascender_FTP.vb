@@ -758,5 +758,11 @@ Partial Public Class clDB_Ascender_FTP
         Return StringTable.StringTable.GetMessageText(Id)
     End Function
 
+    ''' <summary>How a line is written: the standard way, or the alternate one some codes need.</summary>
+    Private Enum ProcessState
+        Standard
+        Alternate
+    End Enum
+
 End Class
 End Namespace

@@ -64,11 +64,11 @@ Public Class clDB_Microsoft_Nav
 
             Dim FixedStaffNumber As String = ""
 
-            Dim Submitted As clSubmitted.clSubmittedRow = useSubmit.Rows(iCount)
+            Dim Submitted As clSubmitted.clRow = useSubmit.Rows(iCount)
             ' Rows whose staff code has no matching member are skipped and produce no line.
             Dim FoundStaffIndex As Integer = useSubmit.Staff.IndexOf(Submitted.StaffCode, True)
             If FoundStaffIndex <> -1 Then
-                Dim Member As clSubmitted.clMember = useSubmit.Staff(FoundStaffIndex)
+                Dim Member As clStaff.Entry = useSubmit.Staff(FoundStaffIndex)
                 ' Hidden staff get no line at all.
                 If Not Member.DoNotShowOnTimesheet Then
                     ' Every column from 1 to TimesheetColumnCount adds one field. Unmapped

@@ -423,5 +423,8 @@ NextStaffRow:
             Me.Spans.Add(newItem)
         End Sub
     End Class
+    ''' <summary>What this payroll calls a timesheet (see TimesheetColumnTitle), in sentence case.</summary>
+    Private Const COMMON_NOUN_SINGULAR_SENTENCE_CASE As String = "Time sheet"
+
 End Class
 End Namespace

@@ -21,7 +21,7 @@ Public Class clExportAttache
     ''' </summary>
     Public Function getLeave(ByVal newSubCols As List(Of clSubmittedItem), ByVal empDetails As List(Of clStaff), ByVal newColumns As List(Of String), ByVal LocOpts As clLocOpts) As Boolean
         outExceptionReport = New clPrintData
-        For c1 = 0 To newSubCols.Count - 1
+        For c1 As Integer = 0 To newSubCols.Count - 1
             Dim sect As New clPrintData.SectionDetail("Site: " & newSubCols(c1).FullSiteName, 20, 28, 100, False)
             Dim hr As New clPrintData.HeadingRowDetail(40, enumTextAlignment.MiddleCentre, 14, FontStyle.Bold, False)
             hr.Cells.AddText(StringTable.StringTable.GetMessageText(29224), CType(-1, enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
@@ -116,7 +116,7 @@ Public Class clExportAttache
     ''' </summary>
     Public Function getLeaveAPI2(ByVal SiteGarviDex As Core.GarviDexSettings, ByVal newSubCols As List(Of clSubmittedItem), ByVal newColumns As List(Of String), ByVal LocOpts As Core.LoginSettings) As Boolean
         outExceptionReport = New clPrintData
-        For c1 = 0 To newSubCols.Count - 1
+        For c1 As Integer = 0 To newSubCols.Count - 1
             Dim sect As New clPrintData.SectionDetail("Site: " & newSubCols(c1).FullSiteName, 20, 28, 100, False)
             Dim hr As New clPrintData.HeadingRowDetail(40, enumTextAlignment.MiddleCentre, 14, FontStyle.Bold, False)
             hr.Cells.AddText(StringTable.StringTable.GetMessageText(29224), CType(-1, enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
@@ -207,7 +207,7 @@ Public Class clExportAttache
     ''' </summary>
     Public Function getLeaveInOT(ByVal newSubCols As List(Of clSubmittedItem)) As Boolean
         outExceptionReport = New clPrintData
-        For c1 = 0 To newSubCols.Count - 1
+        For c1 As Integer = 0 To newSubCols.Count - 1
             Dim colIndex As Integer = newSubCols(c1).Sheet.Columns.IndexOf(StringTable.StringTable.GetMessageText(135776))
             If colIndex <> -1 Then
                 periodStartDate = newSubCols(c1).StartDate
@@ -283,7 +283,7 @@ Public Class clExportAttache
     ''' </summary>
     Public Function getLeaveInOTAPI2(ByVal SiteGarviDex As Core.GarviDexSettings, ByVal newSubCols As List(Of clSubmittedItem)) As Boolean
         outExceptionReport = New clPrintData
-        For c1 = 0 To newSubCols.Count - 1
+        For c1 As Integer = 0 To newSubCols.Count - 1
             Dim colIndex As Integer = newSubCols(c1).Sheet.Columns.IndexOf(StringTable.StringTable.GetMessageText(135776))
             If colIndex <> -1 Then
                 periodStartDate = newSubCols(c1).StartDate

@@ -474,7 +474,7 @@ Public Class clGRidActions
     ''' channel stays zero, so black is never lightened, and 0 returns the colour unchanged.
     ''' </summary>
     Public Function LightenColor(ByVal FromColor As Color, Optional ByVal PercentageAdjustment As Double = 0.3) As Color
-        Dim newCL As New clsSkin2.HLSRGB()
+        Dim newCL As New clsSkin2.HlsColor()
         newCL.Color = FromColor
 
         Dim Percent As Double = PercentageAdjustment

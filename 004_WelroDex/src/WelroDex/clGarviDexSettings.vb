@@ -263,6 +263,19 @@ Namespace WelroDex
     ''' negative one, is returned as it is. The constructor also sets 90, so zero only appears if it
     ''' is assigned directly to SplitBrkDifferential.
     ''' </summary>
+    ''' <summary>
+    ''' The site name that stands for the central payroll bureau itself, which the server knows by
+    ''' the session's username; no real site is named so.
+    ''' </summary>
+    Public Const CENTRAL_PAYROLL_BUREAU_FAKE_SITE_NAME As String = "*CENTRAL PAYROLL BUREAU*"
+
+    ''' <summary>The long date format of the user's language, for dates written into messages.</summary>
+    Public ReadOnly Property Format_DateLanguage As String
+        Get
+            Return Globalization.CultureInfo.CurrentCulture.DateTimeFormat.LongDatePattern
+        End Get
+    End Property
+
     Public ReadOnly Property SplitBreakDifferential As Integer
         Get
             If SplitBrkDifferential = 0 Then
@@ -426,7 +439,7 @@ Namespace WelroDex
         ''' Image64bit, the GPS fields and MaxHours are left at their defaults, so LinkedRoles is
         ''' Nothing. Duplicate names are not rejected.
         ''' </summary>
-        Public Function Add(ByVal Name As String, ByVal MYOBJob As String, ByVal ParallelMYOBJob As String, ByVal Ratio As Integer) As clDepartment
+        Public Overloads Function Add(ByVal Name As String, ByVal MYOBJob As String, ByVal ParallelMYOBJob As String, ByVal Ratio As Integer) As clDepartment
 
             Dim NewItem As New clDepartment
             NewItem.Name = Name

@@ -28,11 +28,11 @@ Partial Public Class clHoursRoster
                     For j = 0 To ItemCount
                         If ForSMSOnly Then
                             If Days(i).RosterSplits(j).SendOnSMS Then
-                                TotalMinutes += Days(i).RosterSplits(j).Span.TotalMinutes
+                                TotalMinutes += Days(i).RosterSplits(j).Span.Minutes
                             Else
                             End If
                         Else
-                            TotalMinutes += Days(i).RosterSplits(j).Span.TotalMinutes
+                            TotalMinutes += Days(i).RosterSplits(j).Span.Minutes
                         End If
                     Next j
                 Next i
@@ -61,11 +61,11 @@ Partial Public Class clHoursRoster
                     For j = 0 To ItemCount
                         If ForSMSOnly Then
                             If Days(i).RosterSplits(j).SendOnSMS Then
-                                TotalMinutes += Days(i).RosterSplits(j).Span.TotalMinutes
+                                TotalMinutes += Days(i).RosterSplits(j).Span.Minutes
                             Else
                             End If
                         Else
-                            TotalMinutes += Days(i).RosterSplits(j).Span.TotalMinutes
+                            TotalMinutes += Days(i).RosterSplits(j).Span.Minutes
                         End If
                     Next j
                 Next i
@@ -97,11 +97,11 @@ Partial Public Class clHoursRoster
                     For j = 0 To ItemCount
                         If ForSMSOnly Then
                             If Days(i).RosterSplits(j).SendOnSMS Then
-                                TotalMinutes += Days(i).RosterSplits(j).Span.TotalMinutes
+                                TotalMinutes += Days(i).RosterSplits(j).Span.Minutes
                             Else
                             End If
                         Else
-                            TotalMinutes += Days(i).RosterSplits(j).Span.TotalMinutes
+                            TotalMinutes += Days(i).RosterSplits(j).Span.Minutes
                         End If
                     Next j
                 Next i

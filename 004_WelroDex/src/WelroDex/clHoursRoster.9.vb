@@ -100,7 +100,7 @@ Partial Public Class clHoursRoster
 
             If RosterSplits.Count > 0 Then
                 If Not StaffPayGroup = "" Then
-                    RoleIndex = payUse.IndexOfRole(RosterSplits(0).RoleType, StaffPayGroup)
+                    RoleIndex = PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfRole(payUse, RosterSplits(0).RoleType, StaffPayGroup)
                 End If
                 If RoleIndex = -1 OrElse payUse.Roles(RoleIndex).NoRosterPrint = False Then
                     With RosterSplits(0)
@@ -111,7 +111,7 @@ Partial Public Class clHoursRoster
 
             For X = 1 To RosterSplits.Count - 1
                 If Not StaffPayGroup = "" Then
-                    RoleIndex = payUse.IndexOfRole(RosterSplits(X).RoleType, StaffPayGroup)
+                    RoleIndex = PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfRole(payUse, RosterSplits(X).RoleType, StaffPayGroup)
                 End If
 
                 Dim S As clSplit = RosterSplits(X)

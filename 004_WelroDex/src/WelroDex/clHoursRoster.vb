@@ -116,7 +116,7 @@ Partial Public Class clHoursRoster
                             iStaff = stfUse.IndexOf(shift.StaffCode, False)
                             StaffPayGroup = ""
                             If iStaff <> -1 Then
-                                StaffPayGroup = stfUse.Staff(iStaff).PayGroup
+                                StaffPayGroup = stfUse.Item(iStaff).PayGroup
                             End If
 
                             StaffDepts = New List(Of String)
@@ -259,9 +259,9 @@ Partial Public Class clHoursRoster
             'Add all staff I missed...
 
             For i = 0 To stfUse.Count - 1
-                If stfUse.Staff(i).WasTerminatedBefore(StartDate) = False AndAlso IndexOf(stfUse.Staff(i).Code) = -1 Then
+                If stfUse.Item(i).WasTerminatedBefore(StartDate) = False AndAlso IndexOf(stfUse.Item(i).Code) = -1 Then
                     If _comodMain.InDepartment(stfUse(i).Code, DepartmentFilter) Then
-                        Rows.Add(stfUse.Staff(i).Code)
+                        Rows.Add(stfUse.Item(i).Code)
                     End If
                 End If
             Next

@@ -28,6 +28,11 @@ Public Class clPeriod
         Me.EndTime = New clTime([DateTime], EndTime)
     End Sub
 
+    ''' <summary>A copy of Span, with times of its own.</summary>
+    Sub New(ByVal Span As clPeriod)
+        Me.New(Span.StartTime, Span.EndTime)
+    End Sub
+
     ''' <summary>
     ''' Fields are read directly, so a Nothing operand throws rather than comparing.
     ''' </summary>

@@ -1509,6 +1509,12 @@ Namespace WelroDex
 
         End Sub
     End Class
+    ''' <summary>
+    ''' Orders splits by start time, earliest first.
+    ''' </summary>
+    Public Shared Function SplitComparitor(ByVal x As clSplit, ByVal y As clSplit) As Integer
+        Return x.Span.StartTime.MinutesSinceMidnight.CompareTo(y.Span.StartTime.MinutesSinceMidnight)
+    End Function
     <Serializable()> Public Class clSplit
         Public rawAPI_ID As Integer
         Public Span As New clPeriod

@@ -9,6 +9,16 @@ Namespace WelroDex
 
 Public Class clSales
 
+    ' Columns of the POS sales report table and the messages of the sales import.
+    Private Const LANGUAGE_DEPARTMENT_SALES_CODE As String = "Department Code"
+    Private Const LANGUAGE_DEPARTMENT_SALES_BUSINESS_DATE As String = "Business Date"
+    Private Const LANGUAGE_DEPARTMENT_NAME2 As String = "Department Name"
+    Private Const LANGUAGE_DEPARTMENT_SALES_COGS As String = "COGS"
+    Private Const LANGUAGE_DEPARTMENT_SALES_NET_SALES As String = "Net Sales"
+    Private Const LANGUAGE_THIS_POS_SYSTEM_DOES_NOT_SUPPORT_SALES_DEPARTS As String = "This POS system does not support sales by department."
+    Private Const LANGUAGE_UNABLE_TO_LOAD_SALES_DATE As String = "Unable to load the sales data: "
+    Private Const LANGUAGE_UNABLE_TO_OPEN_BLUIZE_DB As String = "Unable to open the POS database: "
+    Private Const LANGUAGE_UNABLE_OBTAIN_COMPLETE_SALES_DATA As String = "Unable to obtain complete sales data."
 
     Public Class clsRalderexData
         Public SaleDate As Date
@@ -334,7 +344,7 @@ Public Class clSales
             Dim cmdSql As SqlClient.SqlDataAdapter
             Dim dsGetSales As DataSet
 
-            Dim util As New Utilities.Utils
+            Dim util As New Utils
 
 
             Dim sqlUsername As String = ""
@@ -430,7 +440,7 @@ Public Class clSales
             errMsg = ""
             Dim SalesID As String = "70954"
 
-            Dim util As New Utilities.Utils
+            Dim util As New Utils
 
             sqlConn = util.MakeSqlClientCon(sqlServername, sqlUsername, sqlPassword, "", "SalesReceiverV3", "", errMsg)
             If sqlConn IsNot Nothing Then
@@ -614,7 +624,7 @@ Public Class clSales
         Try
             Dim sqlConn As New SqlClient.SqlConnection
 
-            Dim util As New Utilities.Utils
+            Dim util As New Utils
 
 
             Dim sqlUsername As String = ""

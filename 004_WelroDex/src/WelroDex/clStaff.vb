@@ -75,7 +75,7 @@ Namespace WelroDex
     End Sub
 
     ''' <summary>
-    ''' Add never gives a new entry the caller's own object: it stores item.Clone and returns the
+    ''' Add never gives a new entry the caller's own object: it stores Clone(item) and returns the
     ''' object held in the list, so later edits must go through the returned entry. An existing code
     ''' is overwritten in place. A generated code is never already in use, so it is always appended.
     ''' </summary>
@@ -126,7 +126,7 @@ Namespace WelroDex
             If MyBase.Item(n).Code = item.Code Then
                 ' The replacement takes item's rawAPI_ID as it is. No new ID is assigned, and the
                 ' ID held by the replaced entry is not carried over.
-                MyBase.Item(n) = item.Clone
+                MyBase.Item(n) = Clone(item)
                 Dim entReturn As Entry = MyBase.Item(n)
                 Return entReturn
             End If
@@ -137,7 +137,7 @@ Namespace WelroDex
             item.rawAPI_ID = GetNextAPI_ID()
         End If
 
-        MyBase.Add(item.Clone)
+        MyBase.Add(Clone(item))
 
         Return MyBase.Item(Count - 1)
     End Function
@@ -153,12 +153,12 @@ Namespace WelroDex
         entNew.Code = NonPayroll.StaffCode
         entNew.Surname = NonPayroll.Surname
         entNew.FirstName = NonPayroll.FirstName
-        entNew.Sites = NonPayroll.Sites.Clone
+        entNew.Sites = Clone(NonPayroll.Sites)
         ' A missing AltRates list becomes an empty list, so the entry never holds Nothing here.
         If NonPayroll.AltRates Is Nothing Then
             entNew.AltRates = New List(Of clStaff.clAltRate)
         Else
-            entNew.AltRates = NonPayroll.AltRates.Clone
+            entNew.AltRates = Clone(NonPayroll.AltRates)
         End If
         entNew.DOB = NonPayroll.DOB
         entNew.Gender = NonPayroll.Gender
@@ -203,10 +203,10 @@ Namespace WelroDex
         entNew.StaffCode = FromStaff.Code
         entNew.Surname = FromStaff.Surname
         entNew.FirstName = FromStaff.FirstName
-        entNew.Sites = FromStaff.Sites.Clone
+        entNew.Sites = Clone(FromStaff.Sites)
         entNew.DOB = FromStaff.DOB
         entNew.Gender = FromStaff.Gender
-        entNew.AltRates = FromStaff.AltRates.Clone
+        entNew.AltRates = Clone(FromStaff.AltRates)
         entNew.PayGroup = FromStaff.PayGroup
         entNew.BaseHourlyRate = FromStaff.BaseHourlyRate
         entNew.FixedHours = FromStaff.FixedHours
@@ -420,7 +420,7 @@ Namespace WelroDex
         Dim mStaffCodes As New List(Of String)
 
         Sub New(StaffCodes As List(Of String))
-            mStaffCodes = StaffCodes.Clone
+            mStaffCodes = Clone(StaffCodes)
         End Sub
 
         Public Function Compare(ByVal a As Entry, ByVal b As Entry) As Integer Implements IComparer(Of Entry).Compare

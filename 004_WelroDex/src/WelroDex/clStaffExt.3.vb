@@ -55,7 +55,7 @@ Partial Public Class clStaffExt
                         If (Items(en).ExcludeFromBudget = True) Then Return True
                     End If
                     ' Default is false, unless rec.hideThisStaff says differently.
-                    If (_comodFiles.Access.GotPerm(enumUserPerm.SEE_ADMIN_FINANCIALS) = True) Then Return False
+                    If (_comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) = True) Then Return False
                     ' This runs only for users without SEE_ADMIN_FINANCIALS. A central hide
                     ' override that is set decides the result outright, and the local hide flag is
                     ' then ignored.
@@ -91,7 +91,7 @@ Partial Public Class clStaffExt
         Get
             Dim en As Integer
             For en = 0 To Items.Count - 1
-                If (Items(en).Code = StaffRec.StaffCode) Then
+                If (Items(en).Code = StaffRec.Code) Then
                     ' The internal value here is the local flag only; central overrides are never
                     ' consulted.
                     If (GetInternalValue = True) Then
@@ -104,7 +104,7 @@ Partial Public Class clStaffExt
                     ' suppress a local True. The result is True if either flag is True.
                     If (Items(en).ExcludeFromBudget = True) Then Return True
                     ' Default is false, unless rec.hideThisStaff says differently.
-                    If (_comodFiles.Access.GotPerm(enumUserPerm.SEE_ADMIN_FINANCIALS) = True) Then Return False
+                    If (_comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) = True) Then Return False
                     ' Hidden staff are excluded for users without SEE_ADMIN_FINANCIALS if either
                     ' the central or the local hide flag is True.
                     If (StaffRec.CentralOverrides.HideFromNonAdminUsers = True) Then Return True
@@ -117,13 +117,13 @@ Partial Public Class clStaffExt
         Set(ByVal value As Boolean)
             Dim en As Integer
             For en = 0 To Items.Count - 1
-                If (Items(en).Code = StaffRec.StaffCode) Then
+                If (Items(en).Code = StaffRec.Code) Then
                     Items(en).ExcludeFromBudget = value
                     Return
                 End If
             Next
             Dim er As New Entry
-            er.Code = StaffRec.StaffCode
+            er.Code = StaffRec.Code
             er.ExcludeFromBudget = value
             Items.Add(er)
         End Set

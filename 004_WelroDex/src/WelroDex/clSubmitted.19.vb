@@ -33,6 +33,28 @@ Partial Public Class clSubmitted
             End Set
         End Property
 
+        ''' <summary>True when the row holds an adjustment for the column.</summary>
+        Default Public ReadOnly Property Item(ByVal ColIndex As Integer) As Boolean
+            Get
+                Return Adjustments(ColIndex) <> 0
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The hours of the row's paid splits in this role, the role an accrual is taken through;
+        ''' for example a 09:00-16:30 split in the role gives 7.5.
+        ''' </summary>
+        Public Function AccrualValueInHours(ByVal RoleName As String) As Single
+            Dim minutes As Single = 0
+            For DayIdx As Integer = 0 To Days.Length - 1
+                If Days(DayIdx) Is Nothing OrElse Days(DayIdx).PaidSplits Is Nothing Then Continue For
+                For Each sp As clSubmitted.clPaidSplit In Days(DayIdx).PaidSplits
+                    If sp.RoleType = RoleName Then minutes += sp.Span.Minutes
+                Next
+            Next
+            Return minutes / 60
+        End Function
+
         ''' <summary>
         ''' Returns hours. Split spans are summed in minutes and divided by 60, so 450 minutes gives
         ''' 7.5. The minutes from column AccrualAddTSColIndex are passed back separately in minutes.
@@ -58,12 +80,12 @@ Partial Public Class clSubmitted
                             ' A role missing from the pay group still accrues. Only a role found
                             ' with NoHourlyAccrual set is left out.
                             If (RoleIndex = -1) Then
-                                TotalHoursToAccrueOn += sp.Span
+                                TotalHoursToAccrueOn += sp.Span.Minutes
                             ElseIf (payUse.Roles(RoleIndex).NoHourlyAccrual) = False Then
-                                TotalHoursToAccrueOn += sp.Span
+                                TotalHoursToAccrueOn += sp.Span.Minutes
                             End If
                         Else
-                            TotalHoursToAccrueOn += sp.Span
+                            TotalHoursToAccrueOn += sp.Span.Minutes
                         End If
                     End If
                     sp = Nothing

@@ -110,7 +110,7 @@ Partial Public Class clSubmitted
     End Sub
 
     Public Function HoursToAccrueOn(ByVal StaffCode As String, ByVal payUse As clGroups.clPayGroup, ByVal PayGroupName As String, ByVal AccrualTSColIndex As Integer, ByRef outTSColMinutesToAdd As Single) As Single
-        Dim row As Integer = Me.Rows.GetRowIndex(StaffCode)
+        Dim row As Integer = Me.Rows.IndexOf(StaffCode)
         ' A staff code with no row returns 0, and outTSColMinutesToAdd is left as the caller
         ' passed it.
         If row = -1 Then

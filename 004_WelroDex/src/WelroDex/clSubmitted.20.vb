@@ -248,7 +248,7 @@ Partial Public Class clSubmitted
 
         Public Function GetSplitColumnMinutesWithNoDepartment(ColIndex As Integer) As Single
             Dim mSplitColumnMinutesWithNoDepartment As Single = 0
-            For Split = 0 To PaidSplits.Count - 1
+            For Split As Integer = 0 To PaidSplits.Count - 1
                 ' Only splits with a blank department are counted.
                 If PaidSplits(Split).Department = "" Then
                     Dim mraw As Single = 0

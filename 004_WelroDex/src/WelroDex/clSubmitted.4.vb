@@ -102,7 +102,7 @@ Partial Public Class clSubmitted
         Dim twPaidSplit As clPaidSplit
         Dim srRow As clRow
         For rwi = 0 To WithTS.Rows.Count - 1
-            srRow = Rows.IndexOf(WithTS.Rows(rwi).StaffCode, WithTS.Rows(rwi).IsNonPayrollEntry)
+            srRow = Rows.AddIfNew(WithTS.Rows(rwi).StaffCode, WithTS.Rows(rwi).IsNonPayrollEntry)
             ' Only the first 14 days are copied.
             For ci = 0 To 13
                 For Splitsi = 0 To WithTS.Rows(rwi).Days(ci).PaidSplits.Count - 1

@@ -42,7 +42,7 @@ Partial Public Class clSubmitted
     Private Sub Fill_PayGroups_HourlyRates_Multipliers_Allowances_Process(stfUse As clStaff, payUse As clGroups.clPayGroup, StartDate As Date, RowIndex As Integer, siteCustomisedAward As CustomisedAward)
         'RowIndex must be within range of available rows
 
-        Dim StaffIndex As Integer = stfUse.IndexOfCode(Me.Rows(RowIndex).StaffCode, True)
+        Dim StaffIndex As Integer = stfUse.IndexOf(Me.Rows(RowIndex).StaffCode, True)
         Dim useGroup As clGroups.clGroup
         Dim IsPH As Boolean
 
@@ -51,7 +51,7 @@ Partial Public Class clSubmitted
         If StaffIndex = -1 Then
             useGroup = Nothing
         Else
-            useGroup = stfUse.WageGroupAt(StaffIndex, payUse)
+            useGroup = GetPayGroup(stfUse, stfUse(StaffIndex).Code, payUse)
         End If
 
         'process each paid split of each day in the row

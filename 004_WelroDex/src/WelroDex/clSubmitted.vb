@@ -235,5 +235,21 @@ Partial Public Class clSubmitted
     Friend Shared Function GetPubHolCount(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of clPubHols.Entry)).Count
     End Function
+
+    Friend Shared Function CountRows(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function IndexOfStaff(ByVal staff As Object, ByVal staffCode As Object, ByVal includeTerminated As Boolean) As Integer
+        Return DirectCast(staff, Global.WelroDex.clStaff).IndexOf(CStr(staffCode), includeTerminated)
+    End Function
+
+    Friend Shared Function GetPathValue(ByVal paths As Object, ByVal firstKey As Object, ByVal secondKey As Object) As Object
+        Return Global.WelroDex.frmMultiSiteTimeSheets.GetPathByKeys(paths, firstKey, secondKey)
+    End Function
+
+    Friend Shared Function IndexOfSite(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
 End Class
 End Namespace

@@ -133,6 +133,21 @@ Namespace WelroDex
         Return Result
     End Operator
 
+    ''' <summary>A time read as text, as ToString() writes it.</summary>
+    Public Shared Widening Operator CType(ByVal t As clTime) As String
+        Return t.ToString()
+    End Operator
+
+    ''' <summary>A time read as a date: the time of day on the first day (1/1/0001).</summary>
+    Public Shared Widening Operator CType(ByVal t As clTime) As Date
+        Return New Date(1, 1, 1).AddMinutes(t.MinutesSinceMidnight)
+    End Operator
+
+    ''' <summary>A time read as a number: its minutes since midnight.</summary>
+    Public Shared Widening Operator CType(ByVal t As clTime) As Integer
+        Return t.MinutesSinceMidnight
+    End Operator
+
     'Using the basic settings, display this time as a string
     Public Overloads Function ToString() As String
         ' Uses the short markers and drops ":00" on the hour, as in "09a".

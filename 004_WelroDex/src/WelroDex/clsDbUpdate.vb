@@ -122,6 +122,19 @@ Namespace WelroDex
         DefineFields()
         BlankFields()
     End Sub
+
+    ''' <summary>
+    ''' As New(), on the given connection; a database or table name given here is used as it is
+    ''' (empty leaves it unset), and SupressErrors sets SilentMode.
+    ''' </summary>
+    Sub New(ByVal SqlC As SqlConnection, ByVal AltDBName As String, ByVal AltTableName As String, ByVal SupressErrors As Boolean)
+        SqlDBCon = SqlC
+        SilentMode = SupressErrors
+        If AltDBName <> "" Then DataBaseName = AltDBName
+        If AltTableName <> "" Then TableName = AltTableName
+        DefineFields()
+        BlankFields()
+    End Sub
     Public ReadOnly Property mNoFields() As Integer
         Get
             Return mFields.Count

@@ -340,5 +340,12 @@ Partial Public Class clsEmailSend
 
 #End Region
 
+    ''' <summary>Which list of the message an address goes in.</summary>
+    Private Enum RecipientKind
+        ToAddress
+        CCAddress
+        BBCAddress
+    End Enum
+
 End Class
 End Namespace

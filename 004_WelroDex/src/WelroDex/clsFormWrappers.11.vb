@@ -181,7 +181,7 @@ Partial Public Class clsFormWrappers
 
             Dim _computerGarviDexSettings As clGarviDexSettings = _comodMain.Clone(_comodFiles.GarviDex)
 
-            Dim _compFiles As clAccess = CType(_comodFiles.Access.Clone(), clAccess)
+            Dim _compFiles As clAccess = CType(_comodMain.Clone(_comodFiles.Access), clAccess)
 
             Dim Tmpd As SortedList(Of String, List(Of String))
 

@@ -155,6 +155,14 @@ Partial Public Class clsFormWrappers
         Friend Shared Sub SetSinglePeriodSelect(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, frmRGDateRangeOrPeriodSelection).SinglePeriodSelect = value
         End Sub
+
+        Friend Shared Function IsCheckedBox(ByVal checkBox As Object) As Boolean
+            Return DirectCast(checkBox, CheckBox).Checked
+        End Function
+
+        Friend Shared Function StringToText(ByVal value As Object) As Object
+            Return CStr(value)
+        End Function
     End Class
 
 

@@ -145,7 +145,7 @@ Partial Public Class clsFormWrappers
             StaffListsByName.Clear()
             wluser = Cloud.Session.modSession.Username
             _ls = _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
-            _LD = CType(_comodFiles.Access.Clone(), clAccess)
+            _LD = CType(_comodMain.Clone(_comodFiles.Access), clAccess)
             a = SrStaffSel.SelectedStaff
 
             Sitetotal = SRSites(False)

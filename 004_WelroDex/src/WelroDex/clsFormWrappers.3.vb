@@ -345,6 +345,14 @@ Partial Public Class clsFormWrappers
         Friend Shared Sub SetVisible4(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, Control).Visible = value
         End Sub
+
+        Friend Shared Sub SetAllowSorting(ByVal target As Object, ByVal value As Boolean)
+            DirectCast(target, FlexGroupControl).AllowSorting = value
+        End Sub
+
+        Friend Shared Function EscapeSqlText(ByVal utils As Object, ByVal value As Object) As Object
+            Return DirectCast(utils, Global.WelroDex.Utils).EscapeSql(CStr(value))
+        End Function
     End Class
 
 

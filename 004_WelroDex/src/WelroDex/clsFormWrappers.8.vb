@@ -191,6 +191,10 @@ Partial Public Class clsFormWrappers
         Friend Shared Sub SetChecked3(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, CheckBox).Checked = value
         End Sub
+
+        Friend Shared Function AddDataColumn(ByVal columns As Object, ByVal columnName As Object, ByVal columnType As Object) As Object
+            Return DirectCast(columns, DataColumnCollection).Add(CStr(columnName), DirectCast(columnType, Type))
+        End Function
     End Class
 End Class
 End Namespace

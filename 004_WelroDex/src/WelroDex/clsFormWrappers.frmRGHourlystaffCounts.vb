@@ -26,7 +26,7 @@ Partial Public Class clsFormWrappers
             ' These copies are passed to each site load and are assigned back to _comodFiles at
             ' the end of the method.
             Dim CloneGarviDex As clGarviDexSettings = _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
-            Dim CloneAccess As clAccess = CType(_comodFiles.Access.Clone(), clAccess)
+            Dim CloneAccess As clAccess = CType(_comodMain.Clone(_comodFiles.Access), clAccess)
 
             Dim tDate As Date = SRPeriodSel.dtpStart.Value
             ' Time of day is dropped from both ends so the range check on each roster day compares

@@ -120,5 +120,29 @@ Partial Public Class clsGenericAccrImport
     Friend Shared Function GetXmlNodeListCount(ByVal target As Object) As Integer
         Return DirectCast(target, Xml.XmlNodeList).Count
     End Function
+
+    Friend Shared Function CompareTextValues(ByVal left As Object, ByVal right As Object, Optional ByVal textCompare As Boolean = False) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function GetXmlNodeAt(ByVal nodes As Object, ByVal index As Integer) As Object
+        Return DirectCast(nodes, Xml.XmlNodeList)(index)
+    End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Function FindXmlElementsByTag(ByVal element As Object, ByVal tagName As Object) As Object
+        Return DirectCast(element, Xml.XmlElement).GetElementsByTagName(CStr(tagName))
+    End Function
+
+    Friend Shared Function GetXmlAttributes(ByVal target As Object) As Object
+        Return DirectCast(target, Xml.XmlNode).Attributes
+    End Function
+
+    Friend Shared Function ConcatTextArray(ByVal values As Object) As Object
+        Return Global.WelroDex.frmSMSSend.ConcatStringArray(values)
+    End Function
 End Class
 End Namespace

@@ -44,10 +44,26 @@ Public Class clsLeaveDates
                 Dim Min As Integer = 0
                 ' With no shift the day counts as zero minutes, not an error.
                 If leaveShift Is Nothing Then Return Min
-                For Each split In leaveShift.ContainedSplits
+                For Each split As clRoster.clSplit In leaveShift.ContainedSplits
                     Min += split.Span.Minutes
                 Next
                 Return Min
+            End Get
+        End Property
+        ''' <summary>
+        ''' One key per staff member and day, such as "1234|20240131", to keep one entry of each.
+        ''' </summary>
+        Public ReadOnly Property FileKey As String
+            Get
+                Return getStaffCode & "|" & getDateOfLeave.ToString("yyyyMMdd")
+            End Get
+        End Property
+        ''' <summary>
+        ''' The day's leave in hours, from its minutes.
+        ''' </summary>
+        Public ReadOnly Property LeaveValue As Decimal
+            Get
+                Return CDec(getMinutes) / 60D
             End Get
         End Property
         ReadOnly Property getSplitCount As Integer
@@ -57,7 +73,7 @@ Public Class clsLeaveDates
         End Property
         Public Overrides Function ToString() As String
             Dim str As String = "Staff Code: " & getStaffCode & ", Date of Leave: " & getDateOfLeave
-            For Each split In getLeaveShiftStruct.ContainedSplits
+            For Each split As clRoster.clSplit In getLeaveShiftStruct.ContainedSplits
                 str &= ", Leave time: " & split.Span.StartTime.ToString & " - " & split.Span.EndTime.ToString & " "
             Next
             str &= ", Total = " & getMinutes

@@ -49,8 +49,8 @@ Partial Public Class clsSiteFiles
 
                     Next
 
-                    .MaxShiftsPerWeek.Set = v1staffExt.DoMaxShiftsPerWeek(oldone.Code)
-                    .MaxShiftsPerWeek.Value = v1staffExt.MaxShiftsPerWeekVal(oldone.Code)
+                    .MaxShiftsPerWeek.Set = v1staffExt.ShiftLimitPerWeekSet(oldone.Code)
+                    .MaxShiftsPerWeek.Value = v1staffExt.ShiftLimitPerWeek(oldone.Code)
 
                     .Sites = New Core.APIUnorderedUniqueList(Of String)
 
@@ -278,8 +278,8 @@ Partial Public Class clsSiteFiles
                     .ManualMins = oldone.ManualMins
 
                     .MaxHours = New Core.OptionalSingle
-                    .MaxHours.Set = v1staffExt.DoMaxHours(oldone)
-                    .MaxHours.Value = v1staffExt.MaxHoursValue(oldone)
+                    .MaxHours.Set = v1staffExt.DoLimitHours(oldone)
+                    .MaxHours.Value = v1staffExt.LimitHoursValue(oldone)
 
                     .MinHours = New Core.OptionalSingle
                     .MinHours.Set = v1staffExt.DoMinHours(oldone)

@@ -3,6 +3,9 @@ Imports ObsaTo
 Namespace WelroDex
 Partial Public Class clsSiteFiles
 
+    ''' <summary>The message of a call this version does not support.</summary>
+    Private Const FEATURENOTYETAVAILABLEINTHISVERSION As String = "This feature is not available in this version."
+
     ''' <summary>
     ''' Loads pay details once and then returns the cached object on every later call.
     ''' </summary>

@@ -333,7 +333,7 @@ Partial Public Class clsSiteFiles
     ''' An unknown code gives a new item with an empty FirstName rather than Nothing.
     ''' </summary>
     Public Function StaffRecord(ByVal StaffCode As String) As StaffListItem
-        Dim StaffIndex As Integer = Site_Stafflist.IndexOf(StaffCode, True)
+        Dim StaffIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(Site_Stafflist, StaffCode, True)
         Dim StaffMember As StaffListItem = Nothing
 
         If StaffIndex < 0 Then

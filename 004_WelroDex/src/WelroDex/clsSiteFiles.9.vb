@@ -79,7 +79,7 @@ Partial Public Class clsSiteFiles
                 ' to every later date. A site missing from the access list is read centrally
                 ' anyway, and a site missing from the bureau's site list is never read centrally.
                 If DoNotReadCentralPayrollTS Then
-                    If _comodFiles.Access.IndexOf(SiteCode) = -1 Then DoNotReadCentralPayrollTS = False
+                    If _comodFiles.Access.IndexOfSiteCode(SiteCode) = -1 Then DoNotReadCentralPayrollTS = False
                 Else
                     If GarviDexConfig.Sites.IndexOf(SiteCode) = -1 Then DoNotReadCentralPayrollTS = True
                 End If

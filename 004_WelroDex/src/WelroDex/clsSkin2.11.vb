@@ -84,9 +84,9 @@ Partial Public Class clsSkin2
                 With SubM
                     If TopMenu.DropDownItems.Count > 0 Then
                         .Tag = StringTable.StringTable.GetMessageText(30240)
-                        .Font = New Font(CurrentTheme.FormBody.Font.FontFamily, 11, FontStyle.Bold Or FontStyle.Italic)
+                        .Font = New Font(CurrentTheme.FormBody.ItemFont.FontFamily, 11, FontStyle.Bold Or FontStyle.Italic)
                     Else
-                        .Font = New Font(CurrentTheme.FormBody.Font.FontFamily, 9, FontStyle.Regular)
+                        .Font = New Font(CurrentTheme.FormBody.ItemFont.FontFamily, 9, FontStyle.Regular)
                     End If
                     ' Indent grows 10 px per level, so Level 2 gives 20 px.
                     .Padding = New Padding(Level * 10, 3, 3, 3)

@@ -113,7 +113,7 @@ Partial Public Class clsSkin2
         End If
 
         tabPnl.Dock = DockStyle.Top
-        tabPnl.pnlctl.Font = CurrentTheme.FormTitle.Font
+        tabPnl.pnlctl.Font = CurrentTheme.FormTitle.ItemFont
         tabPnl.pnlctl.Padding = New Padding(3, 3, 3, 5)
 
         tabPnl.lblcaption.Text = Item.Text
@@ -125,7 +125,7 @@ Partial Public Class clsSkin2
         End If
 
         tabPnl.ForeColor = CurrentTheme.FormTitle.ForeColor
-        tabPnl.btnClose2.ForeColor = CurrentTheme.FormTitle.ForeColor
+        tabPnl.picClose.ForeColor = CurrentTheme.FormTitle.ForeColor
         tabPnl.pnlctl.ForeColor = CurrentTheme.FormTitle.ForeColor
         tabPnl.lblcaption.ForeColor = CurrentTheme.FormTitle.ForeColor
 
@@ -137,9 +137,9 @@ Partial Public Class clsSkin2
         tabPnl.pnlctl.ForeColor = CurrentTheme.FormTitle.ForeColor
 
         If _borderEnabled Then
-            tabPnl.btnClose2.BackColor = Color.Red
+            tabPnl.picClose.BackColor = Color.Red
         Else
-            tabPnl.btnClose2.BackColor = CurrentTheme.FormBody.BackColor
+            tabPnl.picClose.BackColor = CurrentTheme.FormBody.BackColor
         End If
 
         ' For example, a 30 px panel gives 33, and every existing control moves down by that
@@ -175,8 +175,8 @@ Partial Public Class clsSkin2
         If c.ToString.StartsWith("") Then
             Item.Padding = New Padding(2, 2, 2, 2)
             tabPnl.Padding = New Padding(0)
-            If tabPnl.btnClose2.Visible Then
-                tabPnl.btnClose2.Height = 20
+            If tabPnl.picClose.Visible Then
+                tabPnl.picClose.Height = 20
             End If
         End If
 

@@ -240,6 +240,36 @@ TryOpen:
 		Return True
 	End Function
 
+    ''' <summary>
+    ''' Runs a select on this connection and returns its rows.
+    ''' </summary>
+    Public Function GetDataTable(ByVal Sql As String) As DataTable
+        Dim dt As New DataTable
+        ConnectionOpen()
+        Using da As New SqlDataAdapter(Sql, Connection)
+            da.Fill(dt)
+        End Using
+        Return dt
+    End Function
+
+    ''' <summary>
+    ''' Runs an insert, update or delete on this connection; returns the rows it changed.
+    ''' </summary>
+    Public Function ExecuteNonQuery(ByVal Sql As String) As Integer
+        ConnectionOpen()
+        Using cmd As New SqlCommand(Sql, Connection)
+            Return cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
+    Public Sub RunQuery(ByVal Sql As String)
+        ExecuteNonQuery(Sql)
+    End Sub
+
+    Public Sub Close()
+        ConnectionClose()
+    End Sub
+
     ' change of state handler
     Public Sub Conschange(ByVal sender As Object, ByVal e As System.EventArgs) Handles mycon.StateChange
         Dim CS As ConnectionState = Me.Connection.State

@@ -80,7 +80,7 @@ Partial Public Class cls_SiteStaffLink
         ' The sync runs only after the command returns. If Run_SportalSqlCmd throws, the mirror is
         ' not called.
         Run_SportalSqlCmd(SqlStmt)
-        StaffLinkMirror.SyncStaffLink(Me, "")
+        StaffLinkMirror.MirrorSiteStaffLink(Me, "")
 
 
     End Sub
@@ -198,7 +198,7 @@ Partial Public Class cls_SiteStaffLink
                     ")"
 
         Run_SportalSqlCmd(SqlStmt)
-        StaffLinkMirror.SyncStaffLink(Me, "")
+        StaffLinkMirror.MirrorSiteStaffLink(Me, "")
     End Sub
 
     ''' <summary>

@@ -216,7 +216,7 @@ Partial Public Class frmAccess_API
                 End If
             Next
         End If
-        _siteChanges.ForceMFA = chkMFAReq.Checked
+        _siteChanges.ForceMFA = chkMFA.Checked
         Return _siteChanges
     End Function
 

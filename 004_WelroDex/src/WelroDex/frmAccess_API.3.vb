@@ -250,5 +250,16 @@ Partial Public Class frmAccess_API
             Next
         End If
     End Sub
+
+    ''' <summary>
+    ''' The order the access grid lists sites in: by site name.
+    ''' </summary>
+    Private NotInheritable Class RosterComparers
+        Public Shared ReadOnly [Default] As New RosterComparers
+
+        Public Function CompareSites(ByVal x As clAccess.Site, ByVal y As clAccess.Site) As Integer
+            Return String.Compare(x.Name, y.Name, StringComparison.CurrentCultureIgnoreCase)
+        End Function
+    End Class
 End Class
 End Namespace

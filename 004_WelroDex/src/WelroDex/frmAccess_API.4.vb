@@ -26,14 +26,14 @@ SetUser:
         ' IsDirty marks a user not yet created online. After a successful create, later saves go
         ' through UpdateUser, and the change-email and delete buttons become usable.
         If IsDirty Then
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.CreateUser(Me, _comodFiles.Access.UserName, _comodFiles.Access.PureAPIPass, _comodFiles.Access.PureAPIMasqueradingAs, SelectedEmail, validResponses, True, False) Then Return False
+            If Not SecurityUtilsv2_0.modAPISecurityv2_0.CreateUser(Me, _comodFiles.Access.UserName, _comodFiles.Access.Password, _comodFiles.Access.PureAPIMasqueradingAs, SelectedEmail, validResponses, True, False) Then Return False
             IsDirty = False
             CType(GetChangeEmailButton(Me), Control).Enabled = True
             btnDeleteUser.Enabled = True
         Else
             ' Both the current and the newly entered address are passed, so the service can rename
             ' the user as part of the update.
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.UpdateUser(Me, _comodFiles.Access.UserName, _comodFiles.Access.PureAPIPass, _comodFiles.Access.PureAPIMasqueradingAs, SelectedEmail, EmailInput, validResponses, True, False) Then Return False
+            If Not SecurityUtilsv2_0.modAPISecurityv2_0.UpdateUser(Me, _comodFiles.Access.UserName, _comodFiles.Access.Password, _comodFiles.Access.PureAPIMasqueradingAs, SelectedEmail, EmailInput, validResponses, True, False) Then Return False
         End If
 UpdatedNow:     'By now basic details - such as username & e-mail address will have been updated
         ' IsBusy is held only while the list entry is replaced.
@@ -83,7 +83,7 @@ setErrorHandler:
         Dim vlUser As SecurityUtilsv2_0.modAPISecurityv2_0.AuthDetails.Item, vlIpHome As Integer, vlI As Integer
         With CurrentAccessUser
             .Email = AccessUserEmail
-            .ForceMFA = btnCheckMFA.Checked
+            .ForceMFA = chkMFA.Checked
             vlIpHome = grdSites.usrRows.Count - 1
             For vlI = 0 To vlIpHome
                 ' Only ticked rows become site items, so an unticked site is left out of the

@@ -39,7 +39,7 @@ Partial Public Class frmAccess_API
                 changes.ToRemove.Add(CStr(Me.grdSites.usrRows(i).Tag))
             Next
 
-            If SecurityUtilsv2_0.modAPISecurityv2_0.UpdateUser(Me, _comodFiles.Access.UserName, CStr(_comodFiles.Access.GetPassword), _comodFiles.Access.PureAPIMasqueradingAs, sInfo.Email, "", changes, True, False) Then
+            If SecurityUtilsv2_0.modAPISecurityv2_0.UpdateUser(Me, _comodFiles.Access.UserName, CStr(_comodFiles.Access.Password), _comodFiles.Access.PureAPIMasqueradingAs, sInfo.Email, "", changes, True, False) Then
                 ' The handler is detached so that removing the item and clearing the selection do
                 ' not reach OnChangeEmailClick.
                 RemoveHandler Me.cboUsers.SelectedIndexChanged, AddressOf Me.OnChangeEmailClick
@@ -113,7 +113,7 @@ Partial Public Class frmAccess_API
             ' IsBusy is set only while the combo item is replaced, because the replacement can
             ' raise selection events.
             Me.IsBusy = True
-            Me.cboUsers.Items(Me.cboUsers.SelectedIndex) = Me.CreateUserInfo(Me.EmailInput)
+            Me.cboUsers.Items(Me.cboUsers.SelectedIndex) = Me.GrabAccessUser(Me.EmailInput)
             Me.IsBusy = False
         End If
     End Sub
@@ -124,13 +124,13 @@ Partial Public Class frmAccess_API
 
         ' Columns 0-2 are not permission columns. With 10 columns, columns 3-7 are locked or
         ' unlocked, but only columns 3-6 are set true.
-        lSiteHeight = Me.grdSites.Cols.Count - 3
+        lSiteHeight = Me.grdSites.usrColumns.Count - 3
 
         For j As Integer = 3 To lSiteHeight
             Me.grdSites(j, siteToAllAccess).ReadOnly = toggleon
         Next
 
-        hWidth = Me.grdSites.Cols.Count - 4
+        hWidth = Me.grdSites.usrColumns.Count - 4
 
         For i As Integer = 3 To hWidth
             ' Switching off only unlocks the cells and leaves their values as they were.
@@ -168,7 +168,7 @@ Partial Public Class frmAccess_API
                 Exit Sub
             End If
 
-            lcMax = Me.grdSites.Cols.Count - 4
+            lcMax = Me.grdSites.usrColumns.Count - 4
             For i As Integer = 3 To lcMax
                 Me.grdSites(i, lcColumnIndex).Value = CBool(lcVal)
             Next

@@ -24,6 +24,25 @@ Partial Public Class frmAccess_API
             Return str & " " & clAccess.ViewLoginHistoryPhrase & " " & Email
         End Function
 
+        ''' <summary>
+        ''' The text the user list shows, which it is sorted by.
+        ''' </summary>
+        Public ReadOnly Property Name As String
+            Get
+                Return ToString()
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The index in Items of the site with this name, or -1.
+        ''' </summary>
+        Public Function findSite(ByVal SiteName As String) As Integer
+            For i As Integer = 0 To Items.Count - 1
+                If Items(i).Name = SiteName Then Return i
+            Next
+            Return -1
+        End Function
+
         Public Sub New(ByVal AuthDetails As AuthDetails)
             Username = AuthDetails.Username
             Email = AuthDetails.Email

@@ -91,5 +91,9 @@ Partial Public Class frmAccess_API
     Friend Shared Sub SetColWidthIsPercentage(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, uctGrid).usrColWidthIsPercentage = value
     End Sub
+
+    Friend Shared Sub ClearRowAddInfo(ByVal rows As Object)
+        DirectCast(rows, Global.WelroDex.uctGrid.rowAddInfo).Clear()
+    End Sub
 End Class
 End Namespace

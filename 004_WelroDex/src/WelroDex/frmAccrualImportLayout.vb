@@ -91,10 +91,6 @@ Partial Public Class frmAccrualImportLayout
         Return Global.Availability.Dialogs.AvailabilityForm.LateGetMember(target, targetType, memberName, arguments, argumentNames, typeArguments, copyBack)
     End Function
 
-    Friend Shared Sub SetColumnWidth(ByVal a As Object, ByVal b As Integer)
-        Global.RosterPrinting2.RosterPrintHelper.SetColumnWidth(a, b)
-    End Sub
-
     Friend Shared Sub SetControlEnabled(ByVal control As Object, ByVal enabled As Boolean)
         Global.Availability.Dialogs.AvailabilityForm.SetControlEnabled(control, enabled)
     End Sub
@@ -210,5 +206,29 @@ Partial Public Class frmAccrualImportLayout
     Friend Shared Function GetRows(ByVal target As Object) As Object
         Return DirectCast(target, C1FlexGridBase).Rows
     End Function
+
+    Friend Shared Function GetBisqueColor() As Color
+        Return Color.Bisque
+    End Function
+
+    Friend Shared Function GetCellStyleByName(ByVal styles As Object, ByVal name As Object) As Object
+        Return DirectCast(styles, C1.Win.C1FlexGrid.CellStyleCollection)(CStr(name))
+    End Function
+
+    Friend Shared Function GetColumnAt(ByVal columns As Object, ByVal index As Integer) As Object
+        Return DirectCast(columns, C1.Win.C1FlexGrid.ColumnCollection)(index)
+    End Function
+
+    Friend Shared Function GetYellowColor() As Color
+        Return Color.Yellow
+    End Function
+
+    Friend Shared Function ConvertToUpper(ByVal text As Object) As Object
+        Return UCase(CStr(text))
+    End Function
+
+    Friend Shared Sub SetColumnWidth(ByVal target As Object, ByVal value As Integer)
+        Global.WelroDex.frmCombinedLeaveUnavailability.SetColumnWidth(target, value)
+    End Sub
 End Class
 End Namespace

@@ -7,8 +7,9 @@ Partial Class frmAvailability
     Friend WithEvents cboFilter As uctSortedCombo
     Friend WithEvents _lvwAvailability As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colStartDate As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colEndDate As System.Windows.Forms.ColumnHeader
+    Friend WithEvents StartDateColumn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents EndDateColumn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents WhenAddedColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents btnAvailEdit As System.Windows.Forms.Button
     Friend WithEvents btnAvailDelete As System.Windows.Forms.Button
     Friend WithEvents btnAvailCreate As System.Windows.Forms.Button

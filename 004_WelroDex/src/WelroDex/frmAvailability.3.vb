@@ -42,7 +42,7 @@ Partial Public Class frmAvailability
         cboFilter.Clear()
         For lintStaff = 0 To _currentStaff.Count - 1
             ' Terminated staff cannot be picked in the filter.
-            If Not _currentStaff(lintStaff).Terminated Then
+            If Not _currentStaff(lintStaff).IsTerminated Then
                 cboFilter.Add(_currentStaff(lintStaff).FullName(False, False, False, False), _currentStaff(lintStaff).FullName(False, False, False, False), _currentStaff(lintStaff).Code, lintStaff < _currentStaff.Count - 1)
             End If
         Next

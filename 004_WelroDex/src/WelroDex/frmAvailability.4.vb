@@ -8,6 +8,17 @@ Partial Public Class frmAvailability
     Inherits System.Windows.Forms.Form
     Implements AvailabilityForm.AvailabilityUpdater
 
+    ''' <summary>
+    ''' How the list shows an entry's start, end and entry dates.
+    ''' </summary>
+    Private Const DATE_FORMAT As String = "dd/MM/yyyy"
+
+    ''' <summary>
+    ''' A time of an availability span as the list shows it, the same text as its ToString.
+    ''' </summary>
+    Private Function FormatTimeText(ByVal time As clTime) As String
+        Return time.ToString()
+    End Function
 
     ''' <summary>
     ''' Opens a form to edit an existing availability entry
@@ -16,11 +27,11 @@ Partial Public Class frmAvailability
     ''' and an index to the availability item.
     ''' This tag is then used to find the respective availability item group and individual availability item.</remarks>
     Private Sub btnEdit_Click()
-        If lvwAvailability.SelectedIndices.Count <= 0 Then Exit Sub
+        If _lvwAvailability.SelectedIndices.Count <= 0 Then Exit Sub
 
-        Dim entry As clsTag = CType(lvwAvailability.SelectedItems(0).Tag, clsTag)
+        Dim entry As clsTag = CType(_lvwAvailability.SelectedItems(0).Tag, clsTag)
         Dim ag As clAvailability.Entry = Nothing
-        Dim f = New AvailabilityForm(Me, True, lvwAvailability.SelectedItems(0).Tag, "", CStr(_availabilityData.Items(entry.ItemIndex).StaffId), _availabilityData.Items(entry.ItemIndex).Items(entry.AvailabilityIndex), ag)
+        Dim f = New AvailabilityForm(Me, True, _lvwAvailability.SelectedItems(0).Tag, "", CStr(_availabilityData.Items(entry.ItemIndex).StaffId), _availabilityData.Items(entry.ItemIndex).Items(entry.AvailabilityIndex), ag)
         ' The dialog is shown only if it did not dispose itself while being constructed.
         If Not f.IsDisposed Then
             f.ShowDialog(Me)
@@ -29,7 +40,7 @@ Partial Public Class frmAvailability
 
 
     Private Sub HandleSelectionChanged(sender As System.Object, e As System.EventArgs)
-        If lvwAvailability.SelectedItems.Count = 0 Then
+        If _lvwAvailability.SelectedItems.Count = 0 Then
             btnAvailDelete.Enabled = False
             btnAvailEdit.Enabled = False
             Exit Sub
@@ -47,13 +58,13 @@ Partial Public Class frmAvailability
     Private Sub AddEntryRow(ByVal ag As clAvailability.Entry, ByVal entryTag As Object)
         Dim c As System.DateTime = GetCurrentDateTime()
 
-        lvwAvailability.ListViewItemSorter = Nothing
+        _lvwAvailability.ListViewItemSorter = Nothing
 
         ' The seven extra columns are added only while there are fewer than 12, so they are not
         ' added again for each row.
-        If ag.FortnightlyCycle AndAlso lvwAvailability.Columns.Count < 12 Then
+        If ag.FortnightlyCycle AndAlso _lvwAvailability.Columns.Count < 12 Then
             For i As Integer = 0 To 6
-                lvwAvailability.Columns.Add(GetWeekdayName(i, True) & CStr(LookupResource(17374)), 48, HorizontalAlignment.Center)
+                _lvwAvailability.Columns.Add(GetWeekdayName(i, True) & CStr(LookupResource(17374)), 48, HorizontalAlignment.Center)
             Next
         End If
 
@@ -64,7 +75,7 @@ Partial Public Class frmAvailability
         Dim itm As System.Windows.Forms.ListViewItem
         Dim tempColor As Color
 
-        itm = lvwAvailability.Items.Add(StaffName(_currentStaff, False, LocOpts.ShowSurnameLast, ag.StaffCode, False, False, "", False))
+        itm = _lvwAvailability.Items.Add(StaffName(_currentStaff, False, LocOpts.ShowSurnameLast, ag.StaffCode, False, False, "", False))
         ' This is needed for the per-cell colours to show.
         itm.UseItemStyleForSubItems = False
 
@@ -117,7 +128,7 @@ Partial Public Class frmAvailability
                 End If
 
                 ' The pattern is looked up by the shifted column index, not by the day offset.
-                itm.SubItems(colIndex + 4).Text = DescribeDay(ag.Day(colIndex), tempColor) & CStr(LookupResource(4832)) & dayDate.ToString(CStr(LookupResource(16782)))
+                itm.SubItems(colIndex + 4).Text = DescribeDay(ag.Days(colIndex), tempColor) & CStr(LookupResource(4832)) & dayDate.ToString(CStr(LookupResource(16782)))
                 itm.SubItems(colIndex + 4).ForeColor = Color.White
                 itm.SubItems(colIndex + 4).BackColor = tempColor
                 ' btnEdit_Click reads this tag to find the entry.
@@ -127,7 +138,7 @@ Partial Public Class frmAvailability
             Dim lastDay As Integer = If(ag.FortnightlyCycle, 13, 6)
 
             For i As Integer = 0 To lastDay
-                itm.SubItems.Add(DescribeDay(ag.Day(i), tempColor))
+                itm.SubItems.Add(DescribeDay(ag.Days(i), tempColor))
                 itm.SubItems(i + 4).ForeColor = Color.White
                 itm.SubItems(i + 4).BackColor = tempColor
                 itm.Tag = entryTag

@@ -82,7 +82,7 @@ Partial Public Class frmAvailability
             NewEntry = _comodMain.Clone(Of clAvailability.Entry)(Detail)
 
             ' A row must be selected, or SelectedItems(0) throws.
-            li = lvwAvailability.SelectedItems(0)
+            li = _lvwAvailability.SelectedItems(0)
             li.SubItems(1).Text = Format(Detail.StartDate, StringTable.StringTable.GetMessageText(22826))
             li.SubItems(2).Text = Format(Detail.EndDate, StringTable.StringTable.GetMessageText(22826))
 

@@ -12,7 +12,7 @@ Partial Public Class frmAvailability
         ' cbShowAll.
         For I As Integer = 1 To grdRequests.Rows.Count - 1
             If Not grdRequests.Rows(I).IsNode Then
-                grdRequests(I, CStr(LookupResource(750984))) = cbShowAll.Checked
+                grdRequests(I, CStr(LookupResource(750984))) = chkselall.Checked
             End If
         Next
     End Sub

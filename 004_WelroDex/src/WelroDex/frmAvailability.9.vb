@@ -32,7 +32,7 @@ Partial Public Class frmAvailability
             theDaysOfWeek.Add(WeekdayName(i, False, FirstDayOfWeek.System))
         Next
 
-        _calendarForm.CalendarMain._StartDate = tmpDate
+        _calendarForm._calMain._StartDate = tmpDate
 
         For move As Integer = 0 To _comodFiles.Avail.Count - 1
             currAvail = _comodFiles.Avail(move)
@@ -197,26 +197,26 @@ Partial Public Class frmAvailability
     Private Sub SortAvailabilityList()
         ' The comparer takes the current Sorting value, so Sorting must be set first.
         If _comodFiles.LocOpts.Control.ReverseAvailability Then
-            lvwAvailability.Sorting = SortOrder.Descending
-            lvwAvailability.ListViewItemSorter = New ListViewItemComparer(1, lvwAvailability.Sorting)
+            _lvwAvailability.Sorting = SortOrder.Descending
+            _lvwAvailability.ListViewItemSorter = New ListViewItemComparer(1, _lvwAvailability.Sorting)
         Else
-            lvwAvailability.Sorting = SortOrder.Ascending
-            lvwAvailability.ListViewItemSorter = New ListViewItemComparer(1, lvwAvailability.Sorting)
+            _lvwAvailability.Sorting = SortOrder.Ascending
+            _lvwAvailability.ListViewItemSorter = New ListViewItemComparer(1, _lvwAvailability.Sorting)
         End If
-        lvwAvailability.Sort()
+        _lvwAvailability.Sort()
     End Sub
 
     Private Sub ApplyListSorting(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Always ascending here, whatever the ReverseAvailability option says.
         If chkEntryOrder.Checked Then
-            lvwAvailability.Sorting = SortOrder.Ascending
-            lvwAvailability.ListViewItemSorter = New ListViewItemComparer(3, lvwAvailability.Sorting)
+            _lvwAvailability.Sorting = SortOrder.Ascending
+            _lvwAvailability.ListViewItemSorter = New ListViewItemComparer(3, _lvwAvailability.Sorting)
         Else
-            lvwAvailability.Sorting = SortOrder.Ascending
-            lvwAvailability.ListViewItemSorter = New ListViewItemComparer(1, lvwAvailability.Sorting)
+            _lvwAvailability.Sorting = SortOrder.Ascending
+            _lvwAvailability.ListViewItemSorter = New ListViewItemComparer(1, _lvwAvailability.Sorting)
         End If
 
-        lvwAvailability.Sort()
+        _lvwAvailability.Sort()
     End Sub
 End Class
 End Namespace

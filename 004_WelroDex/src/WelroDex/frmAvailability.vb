@@ -18,6 +18,8 @@ Partial Public Class frmAvailability
     Friend WithEvents tprequests As System.Windows.Forms.TabPage
     Friend WithEvents chkselall As System.Windows.Forms.CheckBox
     Friend WithEvents btnprintgrid As System.Windows.Forms.Button
+    ' The requests grid filters on this text; the form lays out no search box, so it stays empty.
+    Friend WithEvents txtExecSearch As New System.Windows.Forms.TextBox
     Friend WithEvents tt As System.Windows.Forms.ToolTip
     Friend WithEvents chkEntryOrder As System.Windows.Forms.CheckBox
     Friend WithEvents colWhenAdded As System.Windows.Forms.ColumnHeader
@@ -56,6 +58,22 @@ Partial Public Class frmAvailability
 
     Friend Shared Function LookupResource(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
+    Friend Shared Function FormatTimeText(ByVal time As Object) As Object
+        Return DirectCast(time, Global.WelroDex.clTime).ToString()
+    End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetSportalSiteCode() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
+
+    Friend Shared Function IndexOfStaff(ByVal staff As Object, ByVal staffCode As Object, ByVal includeTerminated As Boolean) As Integer
+        Return DirectCast(staff, Global.WelroDex.clStaff).IndexOf(CStr(staffCode), includeTerminated)
     End Function
 End Class
 End Namespace

@@ -14,6 +14,15 @@ Partial Public Class frmBulkImport_API
     Private UpdateCount As Integer = 0
     Private DeleteCount As Integer = 0
     Private InsertCount As Integer = 0
+    ''' <summary>
+    ''' The generic bulk import, without award details or the parallel payroll, for the site's own
+    ''' payroll format.
+    ''' </summary>
+    Public Sub New()
+        Me.InitializeComponent()
+        Me.PayrollFormat = _comodFiles.GarviDex.PayrollFormat
+    End Sub
+
     Public Sub New(ByVal AwardDetails As SortedList(Of String, clGroups), ByVal RunningParallel As Boolean, ByVal PayrollFormat As modEnums.enmPayrollFormat)
         Me.InitializeComponent()
         Me.mAwardDetails = AwardDetails

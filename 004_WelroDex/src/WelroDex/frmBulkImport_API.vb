@@ -91,5 +91,21 @@ Partial Public Class frmBulkImport_API
     Friend Shared Function GetStoresProgressBar(ByVal target As Object) As Object
         Return DirectCast(target, frmBulkImport_API).pbStores
     End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Function IsSystemEngineerUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function ShowDialogForOwner(ByVal form As Object, ByVal owner As Object) As DialogResult
+        Return DirectCast(form, Form).ShowDialog(DirectCast(owner, IWin32Window))
+    End Function
+
+    Friend Shared Function GetGroupForDate(ByVal groups As Object, ByVal periodStartDate As Date) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGroupsAt(groups, periodStartDate)
+    End Function
 End Class
 End Namespace

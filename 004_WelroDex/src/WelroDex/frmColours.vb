@@ -350,5 +350,9 @@ Partial Public Class frmColours
     Friend Shared Function GetColourListCount(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of detColour)).Count
     End Function
+
+    Friend Shared Function GetCurrentDate() As Date
+        Return Today
+    End Function
 End Class
 End Namespace

@@ -29,7 +29,7 @@ Namespace WelroDex
                 bExcludeAvailability = chkExcludeUnAvailability.Checked
 
                 'Load new requests
-                If _leaveEnabled AndAlso Not bExcludeLeave Then
+                If _leaveBookingEnabled AndAlso Not bExcludeLeave Then
                     ' cycleReq is shared by the leave and availability queries and is cleared
                     ' before each one.
                     cycleReq.Clear()
@@ -118,16 +118,16 @@ Namespace WelroDex
                     For Each dr As Object In dt.Rows
                         Dim drNew As DataRow = ds.NewRow
                         drNew(StringTable.StringTable.GetMessageText(682166)) = dr(StringTable.StringTable.GetMessageText(67428))
-                        ' Attachment lists are cached in _leaveAttachments by request ID across
+                        ' Attachment lists are cached in _attachments by request ID across
                         ' loads, so each list is built once per ID.
                         If CBool(dr(StringTable.StringTable.GetMessageText(682972))) Then
                             drNew(StringTable.StringTable.GetMessageText(682142)) = StringTable.StringTable.GetMessageText(682200)
                             Dim wb As ListOfLeaveRequestAttachments = Nothing
-                            If Not _leaveAttachments.ContainsKey(CStr(dr(StringTable.StringTable.GetMessageText(67428)))) Then
-                                wb = New ListOfLeaveRequestAttachments(GetSportalSiteCode(), CStr(dr(StringTable.StringTable.GetMessageText(67428))))
-                                _leaveAttachments.Add(CStr(dr(StringTable.StringTable.GetMessageText(67428))), wb)
+                            If Not _attachments.ContainsKey(CStr(dr(StringTable.StringTable.GetMessageText(67428)))) Then
+                                wb = modSportal.Get_AttachmentsFromLeaveRequest(GetSportalSiteCode(), CStr(dr(StringTable.StringTable.GetMessageText(67428))))
+                                _attachments.Add(CStr(dr(StringTable.StringTable.GetMessageText(67428))), wb)
                             Else
-                                wb = _leaveAttachments(CStr(dr(StringTable.StringTable.GetMessageText(67428))))
+                                wb = _attachments(CStr(dr(StringTable.StringTable.GetMessageText(67428))))
                             End If
                         End If
                         ' Each new row starts with this field False.
@@ -193,10 +193,10 @@ Namespace WelroDex
                         Dim notes As String = ""
                         Dim reply As String = ""
                         If Not IsDBNull(dr(StringTable.StringTable.GetMessageText(568048))) Then
-                            notes = _htmlConverter.HTMLToText(dr(StringTable.StringTable.GetMessageText(568048)).ToString())
+                            notes = _utils.HTMLToText(dr(StringTable.StringTable.GetMessageText(568048)).ToString())
                         End If
                         If Not IsDBNull(dr(StringTable.StringTable.GetMessageText(682478))) Then
-                            reply = _htmlConverter.HTMLToText(dr(StringTable.StringTable.GetMessageText(682478)).ToString())
+                            reply = _utils.HTMLToText(dr(StringTable.StringTable.GetMessageText(682478)).ToString())
                         End If
                         drNew(StringTable.StringTable.GetMessageText(682444)) = notes
                         drNew(StringTable.StringTable.GetMessageText(682478)) = reply

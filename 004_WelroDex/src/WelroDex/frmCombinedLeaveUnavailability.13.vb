@@ -182,7 +182,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         GetSportalCounts()
         InitRequestGrids()
-        calMain._PubHols = _comodFiles.PubHols
+        _calMain._PubHols = _comodFiles.PubHols
 
         ' Redraw is off while the grids are filled so they do not repaint after every cell change.
         ' It is switched back on even when nothing was loaded.

@@ -115,9 +115,9 @@ Partial Public Class frmCombinedLeaveUnavailability
         If nCol = AnyGrid.Cols(StringTable.StringTable.GetMessageText(682142)).Index Then
             LARA = Nothing
             If AnyGrid(nRow, nCol) Is Nothing Then Exit Sub
-            If GetDbValue(oMain, AnyGrid(nRow, nCol)).ToString() <> StringTable.StringTable.GetMessageText(682200) Then Exit Sub
-            If _AttachmentLists.ContainsKey(sUniqueKey) Then
-                LARA = _AttachmentLists(sUniqueKey)
+            If GetDbValue(_utils, AnyGrid(nRow, nCol)).ToString() <> StringTable.StringTable.GetMessageText(682200) Then Exit Sub
+            If _attachments.ContainsKey(sUniqueKey) Then
+                LARA = _attachments(sUniqueKey)
             Else
                 Exit Sub
             End If

@@ -251,7 +251,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
     Public Sub JumpToToday()
         ' Now includes the time of day.
-        calMain._StartDate = Now
+        _calMain._StartDate = Now
         LoadCalendar()
     End Sub
 

@@ -103,7 +103,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         iRow = Me.grdAvailability.MouseRow
         iCol = Me.grdAvailability.MouseCol
 
-        Call SuperTooltip1.Hide()
+        Call SuperTooltip.Hide()
 
         ' Row 0 is the header and -1 means outside the cells, so those clicks change nothing.
         If iRow < 1 Or iCol < 0 Then Return

@@ -41,12 +41,12 @@ Partial Public Class frmCombinedLeaveUnavailability
     End Property
 
     ''' <summary>
-    ''' Reload only when IsSiteDisabled is set and _ShowROS or AvailabilityOff is set; otherwise
+    ''' Reload only when IsSiteDisabled is set and _leaveBookingEnabled or AvailabilityOff is set; otherwise
     ''' both totals keep their last values.
     ''' </summary>
     Private Function ShouldReload() As Boolean
         If IsSiteDisabled Then
-            If _ShowROS Then
+            If _leaveBookingEnabled Then
                 Return True
             Else
                 Return AvailabilityOff
@@ -59,13 +59,13 @@ Partial Public Class frmCombinedLeaveUnavailability
     Private Sub RefreshRequestCounts()
         If ShouldReload() Then
             DateDiff(DateInterval.Minute, _lastRefreshTime, Now)
-            ' Each total is reloaded only under its own flag, so with only _ShowROS set the
+            ' Each total is reloaded only under its own flag, so with only _leaveBookingEnabled set the
             ' unavailability total stays as last assigned.
-            If _ShowROS Then
-                _leaveRequestTotal = CountRequestsPending(modSportal.eRequestsTypes.LeaveRequests, _ShowROS, AvailabilityOff)
+            If _leaveBookingEnabled Then
+                _leaveRequestTotal = CountRequestsPending(modSportal.eRequestsTypes.LeaveRequests, _leaveBookingEnabled, AvailabilityOff)
             End If
             If AvailabilityOff Then
-                _unavailabilityRequestTotal = CountRequestsPending(modSportal.eRequestsTypes.AvailabilityRequests, _ShowROS, AvailabilityOff)
+                _unavailabilityRequestTotal = CountRequestsPending(modSportal.eRequestsTypes.AvailabilityRequests, _leaveBookingEnabled, AvailabilityOff)
             End If
             ' Stamped after every reload, even when only one total was fetched.
             _lastRefreshTime = Now

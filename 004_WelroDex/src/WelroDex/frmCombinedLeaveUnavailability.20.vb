@@ -130,7 +130,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         Dim sw As New Stopwatch
         sw.Start()
-        Dim RunBatch As System.Threading.ThreadStart = AddressOf RunBatchCommandsSecond
+        Dim RunBatch As System.Threading.ThreadStart = AddressOf PortalLeaveCallbacks.Instance.RunBatchCommandsFirst
         Dim dlgProgress As New ProgressDlg(CStr(LookupString(687742)), RunBatch, True)
         SkinModule.SkinFormAndFitScreen(dlgProgress, True)
         dlgProgress.ShowDialog()

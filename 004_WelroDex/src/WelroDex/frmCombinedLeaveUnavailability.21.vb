@@ -17,7 +17,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         Dim EditThisNeed As String = ""
         Dim Change As Boolean = False
         Dim FoundRow As Boolean = False
-        Dim WhichRows As List(Of C1.Win.C1FlexGrid.Row) = GridRowUtilities.GridFormatter.FindRowsWithColumnFlag(WhichGrid, CStr(LookupString(320574)), True)
+        Dim WhichRows As List(Of C1.Win.C1FlexGrid.Row) = GridRowUtilities.GridRowHelper.FindRowsWithColumnFlag(WhichGrid, CStr(LookupString(320574)), True)
         WhichRows.Sort(AddressOf CompareRowsByField)
         Dim Grid As C1.Win.C1FlexGrid.C1FlexGrid = WhichGrid
         ' Keeps the caller's Redraw setting so it is turned back on only if it was on before.
@@ -155,7 +155,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         Dim x As Integer
         Dim xMax As Integer
 
-        WLClRowsConfirmedDeclined = GridRowUtilities.GridFormatter.FindRowsWithColumnFlag(grdConfirmedDeclinedRequests, StringResources2.StringTable.GetMessageText(320574), True)
+        WLClRowsConfirmedDeclined = GridRowUtilities.GridRowHelper.FindRowsWithColumnFlag(grdConfirmedDeclinedRequests, StringResources2.StringTable.GetMessageText(320574), True)
         xMax = WLClRowsConfirmedDeclined.Count - 1
         x = 0
 
@@ -173,8 +173,8 @@ Partial Public Class frmCombinedLeaveUnavailability
             Next
 
             ' The batch progress dialog runs only when at least one status was sent.
-            Dim f As Form = New ProgressDlg(CStr(LookupString(687742)), AddressOf RunBatchCommandsThird, True)
-            FormTools.FormHelpers.SkinFormAndFitScreen(f, True)
+            Dim f As Form = New ProgressDlg(CStr(LookupString(687742)), AddressOf PortalLeaveCallbacks.Instance.RunBatchCommandsFirst, True)
+            Helpers2.SkinModule.SkinFormAndFitScreen(f, True)
             CType(f, ProgressDlg).ShowDialog()
         End If
 
@@ -187,7 +187,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
     Private Sub ConfirmAndSetPending(sender As Object, e As EventArgs)
         Dim SelectedIds As List(Of C1.Win.C1FlexGrid.Row)
-        SelectedIds = GridRowUtilities.GridFormatter.FindRowsWithColumnFlag(grdConfirmedDeclinedRequests, CStr(LookupString(320574)), True)
+        SelectedIds = GridRowUtilities.GridRowHelper.FindRowsWithColumnFlag(grdConfirmedDeclinedRequests, CStr(LookupString(320574)), True)
 
         If SelectedIds.Count <> 0 Then
             ' The count shown includes flagged rows that SetToPending will skip. DefaultButton2

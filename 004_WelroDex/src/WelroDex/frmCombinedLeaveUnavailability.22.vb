@@ -19,7 +19,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         includeLeave = gLeaveDates.Count > 0 AndAlso Not chkExcludeLeaveBooking.Checked
         ' The availability grid counts as empty unless it holds more than one row.
-        includeAvailability = grdAvailability.Rows.Count > 1 AndAlso Not chkExcludeAvailability.Checked
+        includeAvailability = grdAvailability.Rows.Count > 1 AndAlso Not chkExcludeUnAvailability.Checked
 
         If Not (includeLeave Or includeAvailability) Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(688590), MsgBoxStyle.OkOnly, Nothing)

@@ -27,11 +27,11 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         If grdStaffOnLeave(row0, col0) Is Nothing Then Exit Sub
         ' Only cells showing the looked-up attachments text start a save.
-        If GetDbValue(ebu, grdStaffOnLeave(row0, col0)).ToString() <> LookupString(682200) Then Exit Sub
+        If GetDbValue(_utils, grdStaffOnLeave(row0, col0)).ToString() <> LookupString(682200) Then Exit Sub
 
-        If Me.mattsL.ContainsKey(rowkey) = False Then Exit Sub
+        If Me._attachments.ContainsKey(rowkey) = False Then Exit Sub
 
-        lst = mattsL(rowkey)
+        lst = _attachments(rowkey)
 
         ' Ask where the user wants the files saved
 
@@ -138,6 +138,10 @@ Partial Public Class frmCombinedLeaveUnavailability
         Me.Close()
     End Sub
 
+    Friend Shared Sub CloseForm(ByVal form As Object)
+        Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
+    End Sub
+
     Private Sub ReloadRequests(sender As Object, e As EventArgs)
         Me.LoadRequestsGrid(True, True)
         Me.ApplyFilters()
@@ -158,7 +162,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' Currently it is just a form to show the rules
 
         fRule = New frmSportalLeaveRequestRestrictions
-        FormTools.FormHelpers.SkinFormAndFitScreen(fRule, True)
+        Helpers2.SkinModule.SkinFormAndFitScreen(fRule, True)
         fRule.ShowDialog(Me)
 
     End Sub

@@ -115,7 +115,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
                     For Each sCode In arLeaveDates.Keys
 
-                        t = StringTable.StringTable.GetMessageText(257310) & App.RosterHelpers.CodeNameFormatter.FullNameFromCode(sCode, True, True, True, False)
+                        t = StringTable.StringTable.GetMessageText(257310) & App.RosterHelpers.CurrentStaff.FullNameFromCode(sCode, True, True, True, False)
                         t = t & StringTable.StringTable.GetMessageText(44902) & JoinStrings2(modSession.Username, sCode) & StringTable.StringTable.GetMessageText(173226)
                         ' The first and last dates in each list are shown as a range, or one date
                         ' if the list has a single entry; an empty list would throw here.
@@ -207,9 +207,9 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' Row 0 is the header. Hovering there leaves any shown tooltip as it is.
         If row > 0 Then
             If grdAvailability(row, StringTable.StringTable.GetMessageText(681664)) IsNot Nothing AndAlso grdAvailability(row, StringTable.StringTable.GetMessageText(681664)) <> "" Then
-                colToolTip.Show(CStr(grdAvailability(row, StringTable.StringTable.GetMessageText(681664))), grdAvailability)
+                SuperTooltip.Show(CStr(grdAvailability(row, StringTable.StringTable.GetMessageText(681664))), grdAvailability)
             Else
-                colToolTip.Hide()
+                SuperTooltip.Hide()
             End If
         End If
 

@@ -22,7 +22,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             ' Row 0 is skipped. While the mouse is there, the current tooltip is neither shown nor
             ' hidden.
             If iRow > 0 Then
-                If Me.grdRequests.Item(iRow, StringTable.StringTable.GetMessageText(681664)) IsNot Nothing AndAlso sql.DBValue(Me.grdRequests.Item(iRow, StringTable.StringTable.GetMessageText(681664))) <> "" Then
+                If Me.grdRequests.Item(iRow, StringTable.StringTable.GetMessageText(681664)) IsNot Nothing AndAlso _utils.DBValue(Me.grdRequests.Item(iRow, StringTable.StringTable.GetMessageText(681664))) <> "" Then
                     GetSuperTooltip().Show(CStr(Me.grdRequests.Item(iRow, StringTable.StringTable.GetMessageText(681664))), Me.grdRequests)
                 Else
                     GetSuperTooltip().Hide()
@@ -113,7 +113,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         For Each oLeave As clsLeaveDates.clsLeaveDate In _leaveDates
             Dim oUnAv As clsLeaveDates.clsLeaveDate = Nothing
             Dim bMatch As Boolean = False
-            Dim sStaffName As String = DirectCast(oLeave.getLeaveStaffName, String)
+            Dim sStaffName As String = DirectCast(oLeave.getStaffCode, String)
             Dim dtDateOfLeave As Date = oLeave.getDateOfLeave
 
             ' Only entries strictly after the moment captured in dtNow are used, and both loops
@@ -142,7 +142,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' - Get all future dates in the other list which have no matching entry, and add them to a sorted list
         For Each oUnAv As clsLeaveDates.clsLeaveDate In LeaveDates
             Dim bMatch As Boolean = False
-            Dim sStaffName As String = DirectCast(oUnAv.getLeaveStaffName, String)
+            Dim sStaffName As String = DirectCast(oUnAv.getStaffCode, String)
             Dim dtDateOfLeave As Date = oUnAv.getDateOfLeave
 
             ' Unavailability marked for deletion is never rostered from this side.
@@ -189,13 +189,13 @@ Partial Public Class frmCombinedLeaveUnavailability
         'Input split and shift data into the rosters
         For Each oLeave As clsLeaveDates.clsLeaveDate In oDates.Values
             For Each oSplitDate As clRoster.clSplit In oLeave.getLeaveShiftStruct.ContainedSplits
-                AmendRosterForLeave(DirectCast(oLeave.getLeaveStaffName, String), oLeave.getDateOfLeave, oSplitDate, oDatesFromFile, StringTable.StringTable.GetMessageText(688960), oFilenames)
+                AmendRosterForLeave(DirectCast(oLeave.getStaffCode, String), oLeave.getDateOfLeave, oSplitDate, oDatesFromFile, StringTable.StringTable.GetMessageText(688960), oFilenames)
             Next
         Next
 
         For Each oUnAv As clsLeaveDates.clsLeaveDate In oDates2.Values
             For Each oSplitDate As clRoster.clSplit In oUnAv.getLeaveShiftStruct.ContainedSplits
-                AmendRosterForLeave(DirectCast(oUnAv.getLeaveStaffName, String), oUnAv.getDateOfLeave, oSplitDate, oDatesFromFile, StringTable.StringTable.GetMessageText(688986), oFilenames)
+                AmendRosterForLeave(DirectCast(oUnAv.getStaffCode, String), oUnAv.getDateOfLeave, oSplitDate, oDatesFromFile, StringTable.StringTable.GetMessageText(688986), oFilenames)
             Next
         Next
 

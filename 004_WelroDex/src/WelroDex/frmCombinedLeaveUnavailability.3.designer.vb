@@ -22,5 +22,6 @@ Partial Class frmCombinedLeaveUnavailability
     Protected WithEvents pnlAvailOptions As System.Windows.Forms.Panel
     Protected WithEvents chkShowDetail As System.Windows.Forms.CheckBox
     Protected WithEvents chkShowAll As System.Windows.Forms.CheckBox
+    Protected WithEvents SuperTooltip As C1.Win.C1SuperTooltip.C1SuperTooltip
 End Class
 End Namespace

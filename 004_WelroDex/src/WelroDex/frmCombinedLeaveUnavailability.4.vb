@@ -222,7 +222,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             CType(GetChkExcludeLeaveBooking(Me), CheckBox).Checked = False
             chkExcludeUnAvailability.Visible = False
             chkExcludeUnAvailability.Checked = False
-            RemoveHandler CType(GetCalMain(Me), uctCalendar).DateRangeSelected, AddressOf OpenLeaveDialog
+            RemoveHandler CType(GetCalMain(Me), uctCalendar)._DateRangeSelected, AddressOf OpenLeaveDialog
         End If
 
         Me.MaximumSize = My.Computer.Screen.WorkingArea.Size

@@ -171,7 +171,7 @@ Namespace WelroDex
             If _comodFiles.Depts.Use Then
                 ' Selecting every department counts as no filter, and selecting none counts as a
                 ' filter.
-                bil = Not (cmbDeptFilter.SelectedItems.Count = cmbDeptFilter.Items.Count)
+                bil = Not (cmbDeptFilter.SelectedItems.Count = cmbDeptFilter._Items.Count)
             Else
                 bil = False
             End If

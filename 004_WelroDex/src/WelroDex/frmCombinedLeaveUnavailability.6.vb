@@ -103,9 +103,9 @@ SetAvailability:
                 ' Cell text follows the detail checkbox, while the cell's user data always holds
                 ' the detailed label. Switching the display mode therefore does not lose the
                 ' detail.
-                slotText = BuildAvailabilityLabel(CType(currentEntry.AvailabilityItem(dayIndex), clAvailability.clDay), dayColor, chkShowDetail.Checked)
+                slotText = BuildAvailabilityLabel(CType(currentEntry.Days(dayIndex), clAvailability.clDay), dayColor, chkShowDetail.Checked)
                 row(StringResources2.StringTable.GetMessageText(595032) & dayIndex.ToString()) = slotText.Trim()
-                grdAvailability.SetUserData(row.Index, grdAvailability.Cols(StringResources2.StringTable.GetMessageText(595032) & dayIndex.ToString()).Index, BuildAvailabilityLabel(CType(currentEntry.AvailabilityItem(dayIndex), clAvailability.clDay), dayColor, True))
+                grdAvailability.SetUserData(row.Index, grdAvailability.Cols(StringResources2.StringTable.GetMessageText(595032) & dayIndex.ToString()).Index, BuildAvailabilityLabel(CType(currentEntry.Days(dayIndex), clAvailability.clDay), dayColor, True))
 
 SetFormat:
                 ' The cell style is chosen by the label's prefix, so the styles depend on the
@@ -155,9 +155,9 @@ LocateEntry:
 SetText:
                 ' The shown text is the label plus a separator and the formatted date. The prefix
                 ' checks below still match because the label comes first.
-                dayText = BuildAvailabilityLabel(CType(currentEntry.AvailabilityItem(dayCol), clAvailability.clDay), dayColor, chkShowDetail.Checked) & StringResources2.StringTable.GetMessageText(4832) & dayDate.ToString(StringResources2.StringTable.GetMessageText(16782))
+                dayText = BuildAvailabilityLabel(CType(currentEntry.Days(dayCol), clAvailability.clDay), dayColor, chkShowDetail.Checked) & StringResources2.StringTable.GetMessageText(4832) & dayDate.ToString(StringResources2.StringTable.GetMessageText(16782))
                 row(StringResources2.StringTable.GetMessageText(595032) & dayCol.ToString()) = dayText.Trim()
-                grdAvailability.SetUserData(row.Index, grdAvailability.Cols(StringResources2.StringTable.GetMessageText(595032) & dayCol.ToString()).Index, BuildAvailabilityLabel(CType(currentEntry.AvailabilityItem(dayCol), clAvailability.clDay), dayColor, True) & StringResources2.StringTable.GetMessageText(4832) & dayDate.ToString(StringResources2.StringTable.GetMessageText(16782)))
+                grdAvailability.SetUserData(row.Index, grdAvailability.Cols(StringResources2.StringTable.GetMessageText(595032) & dayCol.ToString()).Index, BuildAvailabilityLabel(CType(currentEntry.Days(dayCol), clAvailability.clDay), dayColor, True) & StringResources2.StringTable.GetMessageText(4832) & dayDate.ToString(StringResources2.StringTable.GetMessageText(16782)))
 
                 If dayText.StartsWith(StringResources2.StringTable.GetMessageText(23304)) Then
                     grdAvailability.SetCellStyle(rowIndex, grdAvailability.Cols(StringResources2.StringTable.GetMessageText(595032) & dayCol.ToString()).Index, grdAvailability.Styles(StringResources2.StringTable.GetMessageText(681636)))
@@ -185,7 +185,7 @@ SetText:
         Dim availType As modEnums.enmAvailTypes
 
         availType = day.AvailabilityType
-        If availType = modEnums.enmAvailTypes.ANYTIME Then
+        If availType = modEnums.enmAvailTypes.ANY_TIME Then
             dayColor = Color.Green
             ' Anytime is green and not-at-all is red. Every other type uses the highlight colour
             ' and, without detail, shares one generic label.

@@ -106,14 +106,14 @@ Partial Public Class frmCombinedLeaveUnavailability
                 splits.Sort(AddressOf PortalLeaveCallbacks.Instance.CompareSplitsByStart)
 
                 ' Attachments are fetched from the portal once per request id and kept in
-                ' LeaveAttachments, which this method never clears. Later reloads reuse the stored
+                ' _attachments, which this method never clears. Later reloads reuse the stored
                 ' result, even when it is Nothing.
                 atts = Nothing
-                If Not LeaveAttachments.ContainsKey(CStr(lv.ReqId)) Then
+                If Not _attachments.ContainsKey(CStr(lv.ReqId)) Then
                     atts = modSportal.Get_AttachmentsFromLeaveRequest(modSportal.SiteCodeForSportal(), CStr(lv.ReqId))
-                    LeaveAttachments.Add(CStr(lv.ReqId), atts)
+                    _attachments.Add(CStr(lv.ReqId), atts)
                 Else
-                    atts = LeaveAttachments(CStr(lv.ReqId))
+                    atts = _attachments(CStr(lv.ReqId))
                 End If
 
                 For Each sp In splits
@@ -150,9 +150,9 @@ Partial Public Class frmCombinedLeaveUnavailability
                         ' finds Friday. The Monday hours join the Friday row and its end date
                         ' becomes Monday.
                         Do
-                            Filter = StringResources2.StringTable.GetMessageText(682220) & EbUtil.Squote(EbUtil.EscapeSql(lv_staffcode))
-                            Filter = Filter & StringResources2.StringTable.GetMessageText(567624) & EbUtil.Squote(sp.RoleType)
-                            Filter = Filter & StringResources2.StringTable.GetMessageText(567668) & EbUtil.Squote(prev_date.ToString(StringResources2.StringTable.GetMessageText(12760)))
+                            Filter = StringResources2.StringTable.GetMessageText(682220) & _utils.Squote(_utils.EscapeSql(lv_staffcode))
+                            Filter = Filter & StringResources2.StringTable.GetMessageText(567624) & _utils.Squote(sp.RoleType)
+                            Filter = Filter & StringResources2.StringTable.GetMessageText(567668) & _utils.Squote(prev_date.ToString(StringResources2.StringTable.GetMessageText(12760)))
                             FilterSort = StringResources2.StringTable.GetMessageText(682254)
 
                             drs = dt_columns.Select(Filter, FilterSort)
@@ -178,10 +178,10 @@ Partial Public Class frmCombinedLeaveUnavailability
                             dr(StringResources2.StringTable.GetMessageText(494568)) = GetLeaveDate(lv)
                             dr(StringResources2.StringTable.GetMessageText(217854)) = dr(StringResources2.StringTable.GetMessageText(217854)) + GetPeriodMinutes(sp.Span) / 60
                         Else
-                            day_filter = StringResources2.StringTable.GetMessageText(682220) & EbUtil.Squote(EbUtil.EscapeSql(lv_staffcode))
-                            day_filter = day_filter & StringResources2.StringTable.GetMessageText(567624) & EbUtil.Squote(sp.RoleType)
+                            day_filter = StringResources2.StringTable.GetMessageText(682220) & _utils.Squote(_utils.EscapeSql(lv_staffcode))
+                            day_filter = day_filter & StringResources2.StringTable.GetMessageText(567624) & _utils.Squote(sp.RoleType)
                             leave_date = GetLeaveDate(lv)
-                            day_filter = day_filter & StringResources2.StringTable.GetMessageText(567668) & EbUtil.Squote(leave_date.ToString(StringResources2.StringTable.GetMessageText(12760)))
+                            day_filter = day_filter & StringResources2.StringTable.GetMessageText(567668) & _utils.Squote(leave_date.ToString(StringResources2.StringTable.GetMessageText(12760)))
 
                             ' If no earlier row was found, look for a row on this same date.
                             ' Several splits of one day for one role then add up in a single row

@@ -138,18 +138,18 @@ Partial Class frmCombinedLeaveUnavailability
         '
         'cmbDeptFilter
         '
-        Me.cmbDeptFilter.AllowResizing = True
-        Me.cmbDeptFilter.CheckOnClick = True
-        Me.cmbDeptFilter.CollapsedHeight = 22
-        Me.cmbDeptFilter.DelaySelectedIndexChange = False
-        Me.cmbDeptFilter.EmptylistText = ""
-        Me.cmbDeptFilter.ForceBorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.cmbDeptFilter.InitialDropDownItemsCount = 10
-        Me.cmbDeptFilter.MimicDropDownSingleSelect = False
-        Me.cmbDeptFilter.SelectedIndex = -1
-        Me.cmbDeptFilter.SelectedItem = Nothing
-        Me.cmbDeptFilter.ShowSelectAll = True
-        Me.cmbDeptFilter.SortedList = True
+        Me.cmbDeptFilter._AllowResizing = True
+        Me.cmbDeptFilter._CheckOnClick = True
+        Me.cmbDeptFilter._CollapsedHeight = 22
+        Me.cmbDeptFilter._DelaySelectedIndexChangeUntilCollapse = False
+        Me.cmbDeptFilter._EmptylistText = ""
+        Me.cmbDeptFilter._ForceBorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.cmbDeptFilter._InitialDropDownItemsCount = 10
+        Me.cmbDeptFilter._MimicDropDownSingleSelect = False
+        Me.cmbDeptFilter._SelectedIndex = -1
+        Me.cmbDeptFilter._SelectedItem = Nothing
+        Me.cmbDeptFilter._ShowSelectAll = True
+        Me.cmbDeptFilter._SortedList = True
         Me.cmbDeptFilter.DataSource = Nothing
         Me.cmbDeptFilter.DisplayMember = ""
         Me.cmbDeptFilter.LoadingData = False
@@ -533,9 +533,9 @@ Partial Class frmCombinedLeaveUnavailability
         '
         '_calMain
         '
-        Me._calMain.DaysAcross = 14
-        Me._calMain.DaysDown = 10
-        Me._calMain.StartDate = New Date(2013, 1, 18, 0, 0, 0, 0)
+        Me._calMain._DaysAcross = 14
+        Me._calMain._DaysDown = 10
+        Me._calMain._StartDate = New Date(2013, 1, 18, 0, 0, 0, 0)
         Me._calMain.DateFormat = ""
         Me._calMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me._calMain.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)

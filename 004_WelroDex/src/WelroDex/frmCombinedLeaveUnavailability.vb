@@ -258,5 +258,34 @@ Partial Public Class frmCombinedLeaveUnavailability
     Friend Shared Sub SetColumnWidth(ByVal target As Object, ByVal value As Integer)
         DirectCast(target, Column).Width = value
     End Sub
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetSportalSiteCode() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
+
+    Friend Shared Function ShowMessage(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function GetEntryCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function GetLeaveDate(ByVal leaveDate As Object) As Date
+        Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getDateOfLeave
+    End Function
+
+    Friend Shared Function GetListItemCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Function GetSuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip
+        Return SuperTooltip
+    End Function
 End Class
 End Namespace

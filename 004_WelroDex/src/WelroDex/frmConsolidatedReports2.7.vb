@@ -40,6 +40,17 @@ Partial Public Class frmConsolidatedReports2
 
     End Sub
 
+    ''' <summary>
+    ''' Opens a report chosen from the menus: a report generator form gets its wizard steps before
+    ''' it is shown. Forms open modeless, so the menu stays usable.
+    ''' </summary>
+    Public Sub LoadForm(ByVal frm As Form)
+        If TypeOf frm Is frmRGBaseReport Then
+            CType(frm, frmRGBaseReport).LoadSteps()
+        End If
+        frm.Show()
+    End Sub
+
     Private Sub OpenStaffList(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim obj As New frmRGStaffList()
         LoadForm(obj)

@@ -4,15 +4,15 @@ Partial Public Class frmConsolidatedReports2
 
 
     ''' <summary>
-    ''' A new report instance is built on every call and passed straight to ShowControl; nothing
+    ''' A new report instance is built on every call and passed straight to LoadForm; nothing
     ''' here keeps or reuses it.
     ''' </summary>
     Private Sub OpenDailyStaffNotes(sender As System.Object, e As System.EventArgs)
-        ShowControl(New frmRGDailyStaffNotes())
+        LoadForm(New frmRGDailyStaffNotes())
     End Sub
 
     Private Sub OpenLeaveRequestEnquiry(sender As System.Object, e As System.EventArgs)
-        ShowControl(New frmLeaveRequestEnquiry())
+        LoadForm(New frmLeaveRequestEnquiry())
     End Sub
 
     Private Sub ShowEntitlements(ByVal sender As Object, ByVal e As EventArgs)
@@ -23,7 +23,7 @@ Partial Public Class frmConsolidatedReports2
     End Sub
 
     Private Sub OpenHourlyStaffCounts(ByVal sender As Object, ByVal e As EventArgs)
-        ShowControl(New clsFormWrappers.frmRGHourlystaffCounts())
+        LoadForm(New clsFormWrappers.frmRGHourlystaffCounts())
     End Sub
     Private Sub ShowHourlyStaffCosts(sender As System.Object, e As System.EventArgs)
         Dim frm As New clsFormWrappers.frmRGHourlyStaffCosts
@@ -31,12 +31,12 @@ Partial Public Class frmConsolidatedReports2
     End Sub
 
     Private Sub OpenClockOnByDepartmentAndRoleMobile(sender As System.Object, e As System.EventArgs)
-        ShowControl(New clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly)
+        LoadForm(New clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly)
 
     End Sub
 
     Private Sub OpenAverageHourlyStaffCosts(ByVal sender As Object, ByVal e As EventArgs)
-        ShowControl(New clsFormWrappers.frmRGAvgHourlyStaffCosts())
+        LoadForm(New clsFormWrappers.frmRGAvgHourlyStaffCosts())
 
     End Sub
 
@@ -46,11 +46,11 @@ Partial Public Class frmConsolidatedReports2
     End Sub
 
     Private Sub OpenTimesheetAdjustments(ByVal sender As Object, ByVal e As EventArgs)
-        ShowControl(New clsFormWrappers.frmRGTimesheetAdjustments)
+        LoadForm(New clsFormWrappers.frmRGTimesheetAdjustments)
     End Sub
 
     Private Sub OpenPublishedChangesAudit(ByVal sender As Object, ByVal e As EventArgs)
-        ShowControl(New frmRGPublishedChangeAuditByEmployee())
+        LoadForm(New frmRGPublishedChangeAuditByEmployee())
     End Sub
 
     Private Sub ShowTimesheetNotes(ByVal sender As Object, ByVal e As EventArgs)
@@ -64,11 +64,11 @@ Partial Public Class frmConsolidatedReports2
     ''' item.
     ''' </summary>
     Private Sub OpenTravelLog(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem2.Click
-        ShowControl(New frmRGTravelLog)
+        LoadForm(New frmRGTravelLog)
     End Sub
 
     Private Sub OpenBootReport(ByVal sender As Object, ByVal e As EventArgs) Handles TheBOOTReportC016ToolStripMenuItem.Click
-        ShowControl(New frmRGBOOTReport())
+        LoadForm(New frmRGBOOTReport())
     End Sub
 
     Private Sub ShowUserAccess(ByVal sender As Object, ByVal e As EventArgs)

@@ -549,5 +549,9 @@ Partial Public Class frmConsolidatedReports2
     Friend Shared Sub SetWhosHereItem(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmConsolidatedReports2).WhosHereToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
     End Sub
+
+    Friend Shared Function GetControlsCollection(ByVal target As Object) As Object
+        Return DirectCast(target, Control).Controls
+    End Function
 End Class
 End Namespace

@@ -141,7 +141,7 @@ Partial Public Class frmDepartments_API
         End If
 
         ' Admins can always edit. Anyone else can edit unless DENY_ASSIGN_STAFF_DEPT applies.
-        Me.fgMain.AllowEditing = (_comodFiles.Access.IsCurrentUserAdmin() OrElse Not _comodFiles.Access.IsPermissionAllowed(enumUserPerm.DENY_ASSIGN_STAFF_DEPT))
+        Me.fgMain.AllowEditing = (_comodFiles.Access.IsAdmin() OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_ASSIGN_STAFF_DEPT))
 
         ' The images panel shows only when department images are on and clock-on prompts for a
         ' department.

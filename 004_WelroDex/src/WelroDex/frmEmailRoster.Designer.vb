@@ -127,18 +127,18 @@ Partial Class frmEmailRoster
         '
         'cmbDeptList
         '
-        Me.cmbDeptList.AllowResizing = True
-        Me.cmbDeptList.CheckOnClick = True
+        Me.cmbDeptList._AllowResizing = True
+        Me.cmbDeptList._CheckOnClick = True
         Me.cmbDeptList._CollapsedHeight = 22
-        Me.cmbDeptList.DelayIndexChangeUntilCollapse = False
-        Me.cmbDeptList.EmptyListText = ""
+        Me.cmbDeptList._DelaySelectedIndexChangeUntilCollapse = False
+        Me.cmbDeptList._EmptylistText = ""
         Me.cmbDeptList._ForceBorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.cmbDeptList.InitialDropDownItemsCount = 10
+        Me.cmbDeptList._InitialDropDownItemsCount = 10
         Me.cmbDeptList._MimicDropDownSingleSelect = False
-        Me.cmbDeptList.SelectedIndex = -1
-        Me.cmbDeptList.SelectedItem = Nothing
-        Me.cmbDeptList.ShowSelectAll = True
-        Me.cmbDeptList.SortedList = True
+        Me.cmbDeptList._SelectedIndex = -1
+        Me.cmbDeptList._SelectedItem = Nothing
+        Me.cmbDeptList._ShowSelectAll = True
+        Me.cmbDeptList._SortedList = True
         Me.cmbDeptList.DataSource = Nothing
         Me.cmbDeptList.DisplayMember = ""
         Me.cmbDeptList.LoadingData = False

@@ -102,5 +102,13 @@ Partial Public Class frmEmailRoster
     Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
         Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
     End Function
+
+    Friend Shared Function GetTempFolderPath() As String
+        Return IO.Path.GetTempPath()
+    End Function
+
+    Friend Shared Sub SaveLocalOptions(ByVal form As Object)
+        Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
+    End Sub
 End Class
 End Namespace

@@ -81,6 +81,15 @@ Public Class frmEmployeeOrWeekChooser
         End If
     End Sub
 
+    ''' <summary>
+    ''' As above, opened over the staff edit form that asks for the copy: it sits centred on it.
+    ''' </summary>
+    Public Sub New(ByVal CopyFromAnotherWeek As Boolean, ByVal Staff As ObsaTo.Core.StaffList, ByVal StaffCode As String, ByVal CurrentWeek As Integer, ByRef Leave As List(Of ObsaTo.Core.ShiftTemplate), ByVal ParentForm As Form)
+        Me.New(CopyFromAnotherWeek, Staff, StaffCode, CurrentWeek, Leave)
+        Me.Owner = ParentForm
+        Me.StartPosition = FormStartPosition.CenterParent
+    End Sub
+
     Private Sub populate()
         Dim v As Integer
 

@@ -509,5 +509,50 @@ HookEvents:
     Friend Shared Function GetRosterStartDate2(ByVal target As Object) As Date
         Return DirectCast(target, RosterListItem).StartDate
     End Function
+
+    Friend Shared Function GetControlTextColor() As Color
+        Return SystemColors.ControlText
+    End Function
+
+    Friend Shared Function GetDayFromList(ByVal days As Object, ByVal day As Date) As Object
+        Return DirectCast(days, ObsaTo.Core.Timesheet.DayList)(day)
+    End Function
+
+    Friend Shared Function GetSportalSiteCode() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
+
+    Friend Shared Function GetVerticalScrollBarWidth() As Integer
+        Return SystemInformation.VerticalScrollBarWidth
+    End Function
+
+    Friend Shared Function IsAdminUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function ConvertClockTimesForPrinting(ByVal clockTimes As Object, ByVal fromDate As Date, ByVal toDate As Date) As Object
+        Return Global.WelroDex.ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(DirectCast(clockTimes, ObsaTo.Core.ClockTimes), fromDate, toDate)
+    End Function
+
+    Friend Shared Function IsFortnightlyTimesheet(ByVal garviDex As Object, ByVal startDate As Date, ByVal endDate As Date) As Boolean
+        Return Global.WelroDex._comodMain.FortnightlyTimesheetFromDates(DirectCast(garviDex, Global.WelroDex.clGarviDexSettings), startDate, endDate)
+    End Function
+
+    Friend Shared Sub RemoveSelectedIndexChangedHandler(ByVal combo As Object, ByVal handler As Object)
+        RemoveHandler DirectCast(combo, ComboBox).SelectedIndexChanged, DirectCast(handler, EventHandler)
+    End Sub
+
+    Friend Shared Function IsLoggedInAsSystemEngineer(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Sub SetSelectedComboItem(ByVal combo As Object, ByVal item As Object)
+        DirectCast(combo, ComboBox).SelectedItem = item
+    End Sub
 End Class
 End Namespace

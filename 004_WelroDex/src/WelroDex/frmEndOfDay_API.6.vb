@@ -9,7 +9,7 @@ Partial Public Class frmEndOfDay_API
         ' A confirmed day exits here with the default False, so it is never reported as valid for
         ' entry.
         If DayIsConfirmed Then Exit Function
-        If mbLocked(miDayIndexBase14, StaffCode) Then
+        If DayIsSavedAsIncomplete(miDayIndexBase14, StaffCode) Then
             Return False
         Else
             Return True
@@ -22,7 +22,7 @@ Partial Public Class frmEndOfDay_API
             HasPendingDay = False
         Else
             ' A pending day is one that is neither confirmed nor locked.
-            If mbLocked(miDayIndexBase14) Then
+            If DayIsSavedAsIncomplete(miDayIndexBase14) Then
                 HasPendingDay = False
             Else
                 HasPendingDay = True
@@ -205,7 +205,7 @@ Partial Public Class frmEndOfDay_API
         '
         ' get work time from tShift
         '
-        sngWorkedHours = tShift.Duration / 60
+        sngWorkedHours = TimesheetUtilsv2_0._Shift.modAPIShift.TotalMinutesInclRoles(tShift) / 60
         If chkOnlyShowWorkedHours.Checked Then
             sngWorkedHours = 0.0
             nLastSplitIndex = CInt(rs.ShiftRef.Splits.Count - 1)

@@ -79,7 +79,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
             ' The neighbouring days' splits are passed so that work running across midnight is
             ' grouped into the right worked period.
-            tWkDayList = GetShiftDetailsFromSplitDetails(_comodFiles.GarviDex.BusinessHours.Span, GetSplitBreakDifferential(_comodFiles.GarviDex), dtCurDate,
+            tWkDayList = AwardUtilsv2_0.modAPIAwardDailyShiftv2_0.GetShiftDetailsFromSplitDetails(_comodFiles.GarviDex.BusinessHours.Span, GetSplitBreakDifferential(_comodFiles.GarviDex), dtCurDate,
                                                          guiCurShift.Splits,
                                                          If(guiPrevDayCurShift Is Nothing, Nothing, guiPrevDayCurShift.Splits),
                                                          If(guiNextDayCurShift Is Nothing, Nothing, guiNextDayCurShift.Splits))
@@ -264,8 +264,9 @@ Partial Public Class frmEndOfDay_API_Faster
             blnStaffHaveToken = False
         End If
 
-        BuildStaffList.Sort(Function(ByVal str1 As String, ByVal str2 As String) _
-                                GetNameDeptComparison(str1, str2, sUserName, _sortOrder, blnUsingXero, blnShowAll, staffApi, lstStaffNames, lstStr(str1).Splits.ToList, lstStr(str2).Splits.ToList, blnStaffHaveToken))
+        ' The staff codes are ordered by the comparison that FormStateCopy holds for these shifts.
+        Dim sortState As New FormStateCopy With {.Shifts = lstStr, .LocationCode = sUserName, .Staff = staffApi, .IsLocked = blnUsingXero, .IsVisible = blnShowAll, .Names = lstStaffNames, .IsExpanded = blnStaffHaveToken, .Form = Me}
+        BuildStaffList.Sort(AddressOf sortState.CompareShifts)
     End Function
 
     ''' <summary>

@@ -216,7 +216,7 @@ Partial Public Class frmEndOfDay_API_Faster
 #Region " EOD Methods "
 
 	Public Sub ExtUpdateRules()
-		Dim Departments As List(Of String) = GetEndOfDayDepartments()
+		Dim Departments As List(Of String) = GetEndofDayFilteredDepts()
 		Dim UpdateFlag As Boolean = False
 		Dim i As Integer
 
@@ -224,7 +224,7 @@ Partial Public Class frmEndOfDay_API_Faster
 			' The loop walks backwards so that RemoveAt does not shift entries that are still to
 			' be checked.
 			For i = Departments.Count - 1 To 0 Step -1
-				UpdateFlag = IsDepartmentExcluded(Departments(i))
+				UpdateFlag = HideHoursForStaff(Departments(i))
 				If UpdateFlag Then
 					Departments.RemoveAt(i)
 				End If
@@ -235,7 +235,7 @@ Partial Public Class frmEndOfDay_API_Faster
 				UpdateFlag = True
 			End If
 		Else
-			UpdateFlag = IsUpdateAllowed()
+			UpdateFlag = HideHoursForDay()
 		End If
 
 		Call TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(

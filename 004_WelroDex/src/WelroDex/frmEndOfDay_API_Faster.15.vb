@@ -23,7 +23,7 @@ Namespace WelroDex
 			If mbInitialising Then Exit Sub
 			' A radio change fires for the button being cleared as well. This check lets only the
 			' newly checked button save the option and refresh, so each switch refreshes once.
-			If Not radShowHideMatchRoster.Checked Then Exit Sub
+			If Not radOnlyShowExceptions.Checked Then Exit Sub
 			ReadLocOpts(Me, "", "")
 			LocOpts.Time.LastSelectedEndOfDayOption = enmEndOfDayOpts.HIDE_MATCH_ROSTER
 			WriteLocOpts(Me)
@@ -34,7 +34,7 @@ Namespace WelroDex
 
 		Private Sub OnNoPayFilterChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 			If mbInitialising Then Exit Sub
-			If Not radShowHideNoPay.Checked Then Exit Sub
+			If Not radHideNoPay.Checked Then Exit Sub
 			ReadLocOpts(Me, "", "")
 			LocOpts.Time.LastSelectedEndOfDayOption = enmEndOfDayOpts.HIDE_NO_PAY
 			WriteLocOpts(Me)

@@ -211,5 +211,6 @@ Partial Public Class frmEndOfDay_API_Faster
         End Set
     End Property
 
+
 End Class
 End Namespace

@@ -35,7 +35,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
                 ' If the staff member has no shift on this day, an empty one is added, so miMatch
                 ' always points at a real shift below.
-                miMatch = IndexOfDayShift(_timesheet.Days(tdDate), sStaffCode)
+                miMatch = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(_timesheet.Days(tdDate), sStaffCode)
 
                 If miMatch = -1 Then
                     tsShift = New ObsaTo.Core.Timesheet.Shift
@@ -44,7 +44,7 @@ Partial Public Class frmEndOfDay_API_Faster
                     miMatch = _timesheet.Days(tdDate).Shifts.Count - 1
                 End If
 
-                miSource = IndexOfDayShift(mTimesheetAPIv2_0.Days(tdDate), sStaffCode)
+                miSource = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(mTimesheetAPIv2_0.Days(tdDate), sStaffCode)
 
                 If miSource <> -1 Then
 
@@ -71,7 +71,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
                 ' Without flashbacks, the shifts already in _timesheet are used as they are. A
                 ' result of -1 leaves the total at 0.
-                miMatch = IndexOfDayShift(_timesheet.Days(tdDate), sStaffCode)
+                miMatch = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(_timesheet.Days(tdDate), sStaffCode)
 
             End If
 
@@ -119,7 +119,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' that, no shift is looked up, so the strip is only cleared.
         If miDayIndexBase14 <= IIf(_comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), 13, 6) Then
             If miTopVisibleLine + liI < VisibleLineCount Then
-                miMatch = IndexOfDayShift(_timesheet.Days(tdDate), CStr(ClockLabels(liI).Tag))
+                miMatch = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(_timesheet.Days(tdDate), CStr(ClockLabels(liI).Tag))
             End If
         End If
 

@@ -15,7 +15,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
     Private Function CreateRosterFromTimesheet(ByVal ret As Roster, Optional ByVal sStaffCode As String = "") As Roster
         ' A fortnightly timesheet covers days 0 to 13, otherwise days 0 to 6.
-        Dim iMaxDayNumber As Integer = If(_comodFiles.GarviDex.IsFortnightlyTimesheet(mtTimesheetStartDate, mtTimesheetEndDate), 13, 6)
+        Dim iMaxDayNumber As Integer = If(IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), 13, 6)
         For dayNumber = 0 To iMaxDayNumber
             Dim tDate As Date = mtTimesheetStartDate.AddDays(dayNumber)
             _timesheet.Days(tDate).IsConfirmed = DayIsConfirmed(dayNumber)
@@ -58,7 +58,7 @@ Partial Public Class frmEndOfDay_API_Faster
     Private Sub UpdateDailyTotals()
         _comodMain.GetRolesCountedInWorkedHours(_payGroup, False, True)
         Dim this As Date = mtTimesheetStartDate.AddDays(miDayIndexBase14)
-        If ShowConfirmedMarks AndAlso _comodFiles.Access.CheckPermission(enumUserPerm.SEE_FINANCIALS) Then
+        If ShowConfirmedMarks AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
             ' The font size doubles as the layout state, so the label is moved and resized only
             ' once when switching to showing cost.
             If lblDailyHours.Font.Size = 12 Then
@@ -66,7 +66,7 @@ Partial Public Class frmEndOfDay_API_Faster
                 lblDailyHours.Font = New Font(lblDailyHours.Font.Name, 9, FontStyle.Bold)
                 lblDailyCost.Visible = True
             End If
-            Dim ca As CustomisedAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(_timesheet, _comodFiles.CustomisedAwardBatches.Items(XeroGeneric.sBATCH_OTHER).CustomisedAward)
+            Dim ca As CustomisedAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(_timesheet, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
             Dim dCost As Single = _Day.modAPIDay.Wage(_timesheet.Days(this), modSession.Username, _payGroup.Columns, _comodFiles.StaffAPI, msDepartmentFilter, True, ca)
             ' LoadingRate is a fraction added on top: a cost of 200 with 0.1 gives 220.
             dCost = dCost + (dCost * LoadingRate)
@@ -126,11 +126,11 @@ Partial Public Class frmEndOfDay_API_Faster
             Dim lowerRow As Integer = 0
             If UseFlippedClock Then
                 For i As Integer = lowerRow To upperRow
-                    ClockStrips(i).ClockDisplay = RosterStripAPIv2_0.enmClockTimeDisplay.FLIPPED
+                    ClockStrips(i).ClockTimeDisplay = RosterStripAPIv2_0.enmClockTimeDisplay.FLIPPED
                 Next
             Else
                 For i As Integer = lowerRow To upperRow
-                    ClockStrips(i).ClockDisplay = RosterStripAPIv2_0.enmClockTimeDisplay.NORMAL
+                    ClockStrips(i).ClockTimeDisplay = RosterStripAPIv2_0.enmClockTimeDisplay.NORMAL
                 Next
             End If
         End Set

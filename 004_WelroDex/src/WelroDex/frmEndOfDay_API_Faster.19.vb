@@ -23,10 +23,10 @@ Partial Public Class frmEndOfDay_API_Faster
 
         Dim BusinessHours As clGarviDexSettings.clBusHours = GarviDex.BusinessHours
 
-        _rosterStrips(i) = New RosterStripAPIv2_0(blnAlt, GetType(ShiftEntryPanelBase), DefaultDate, BusinessHours.Span, 6, BusinessHours.BlockLength, LocOpts.MinShiftMinutes, 0, AllRoleNamesAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), GetAllDeptNames(), GetAllDeptTextColours(), GetAllDeptFillColours(), Messages.AllShiftTypes, 60, Color.FromArgb(Colours.Standard.StandardShiftTextColour), Color.FromArgb(Colours.Standard.StandardShiftFillColour), Color.FromArgb(Colours.Standard.ErrorShiftTextColour), Color.FromArgb(Colours.Standard.ErrorShiftFillColour), False, False, False, False, AddressOf GetNewShiftRef, AddressOf ReleaseShiftRef, False, "", GarviDex.EndOfDayByDepartment, False, True)
+        _rosterStrips(i) = New RosterStripAPIv2_0(blnAlt, GetType(ObsaTo.Core.Timesheet.Shift), DefaultDate, BusinessHours.Span, 6, BusinessHours.BlockLength, LocOpts.MinShiftMinutes, 0, AllRoleNamesAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), GetAllDeptNames(), GetAllDeptTextColours(), GetAllDeptFillColours(), Messages.AllShiftTypes, 60, Color.FromArgb(Colours.Standard.StandardShiftTextColour), Color.FromArgb(Colours.Standard.StandardShiftFillColour), Color.FromArgb(Colours.Standard.ErrorShiftTextColour), Color.FromArgb(Colours.Standard.ErrorShiftFillColour), False, False, False, False, AddressOf GetLastInsertIntoShiftMinutes, AddressOf SaveLastInsertIntoShiftMinutes, False, "", GarviDex.EndOfDayByDepartment, False, True)
         ' The clock strip gets no department lists or shift-ref callbacks. It uses this form's
         ' shift colours for both normal and error shifts.
-        ClockStrips(i) = New RosterStripAPIv2_0(blnAlt, GetType(ClockEntryPanel), DefaultDate, BusinessHours.Span, 6, BusinessHours.BlockLength, LocOpts.MinShiftMinutes, 0, AllRoleNamesAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), Nothing, Nothing, Nothing, Messages.AllShiftTypes, 60, ShiftTextColour, ShiftFillColour, ShiftTextColour, ShiftFillColour, False, False, False, False, Nothing, Nothing, False, "", False, False, True)
+        ClockStrips(i) = New RosterStripAPIv2_0(blnAlt, GetType(ObsaTo.Core.ClockTime), DefaultDate, BusinessHours.Span, 6, BusinessHours.BlockLength, LocOpts.MinShiftMinutes, 0, AllRoleNamesAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), Nothing, Nothing, Nothing, Messages.AllShiftTypes, 60, ShiftTextColour, ShiftFillColour, ShiftTextColour, ShiftFillColour, False, False, False, False, Nothing, Nothing, False, "", False, False, True)
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
             ClockStrips(i).SetReadOnlySplit(True, "")
@@ -72,7 +72,7 @@ Partial Public Class frmEndOfDay_API_Faster
         _rosterStrips(i).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         ClockStrips(i).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 
-        AddHandler _rosterStrips(i).SelectionChanged, AddressOf RosterStrip_SelectionChanged
+        AddHandler _rosterStrips(i).SelectionChanged, AddressOf UpdateHoursForDay
         AddHandler _rosterStrips(i).ActionClicked, AddressOf UpdatePaidShifts
         AddHandler _rosterStrips(i).GetNewShiftRef, AddressOf EditShiftEntry
         AddHandler _rosterStrips(i).ManualEntry, AddressOf EditStaffShift
@@ -133,6 +133,26 @@ Partial Public Class frmEndOfDay_API_Faster
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' The action text of the strips. Its text is not in the first commit; the strips here show no
+    ''' action button.
+    ''' </summary>
+    Private NotInheritable Class Messages
+        Public Shared ReadOnly AllShiftTypes As String = String.Empty
+    End Class
+
+    ''' <summary>
+    ''' The caption of the note dialog's button, the same as the form's own OK button.
+    ''' </summary>
+    Private NotInheritable Class LCL
+        Public Const OK As String = "OK"
+    End Class
+
+    ''' <summary>
+    ''' How the hours beside each row are shown, as in the row totals.
+    ''' </summary>
+    Private Const gccFormat4 As String = "#,###,###,##0.0"
 
 End Class
 End Namespace

@@ -77,7 +77,7 @@ Partial Public Class frmEndOfDay_API_Faster
     End Function
 
     Public Overridable Function GetTimeStripParent() As Control
-        Return pnlNoDoubleClick2
+        Return pnlHeadings
     End Function
 
 #End Region
@@ -292,14 +292,14 @@ Partial Public Class frmEndOfDay_API_Faster
             Exit Sub
         End If
         For nLoop = 0 To nCount
-            If Not (_rosterStrips.Item(nLoop) Is Nothing) Then
+            If Not (_rosterStrips(nLoop) Is Nothing) Then
                 ' Locking always applies the given text. Unlocking makes a strip editable only
                 ' when CanEditEndOfDay allows it; otherwise the strip stays read-only with an
                 ' empty note.
                 If [ReadOnly] OrElse CanEditEndOfDay() Then
-                    _rosterStrips.Item(nLoop).SetReadOnlySplit([ReadOnly], ReadOnlyText)
+                    _rosterStrips(nLoop).SetReadOnlySplit([ReadOnly], ReadOnlyText)
                 Else
-                    _rosterStrips.Item(nLoop).SetReadOnlySplit(True, "")
+                    _rosterStrips(nLoop).SetReadOnlySplit(True, "")
                 End If
 
             End If

@@ -57,13 +57,13 @@ Partial Public Class frmEndOfDay_API_Faster
             End If
         End If
 
-        lstDepartments = GetDepartmentList()
+        lstDepartments = GetEndofDayFilteredDepts()
         bHasActivity = False
         If _comodFiles.GarviDex.EndOfDayByDepartment AndAlso lstDepartments.Count > 0 Then
             ' Walk the list from the end, because RemoveAt shifts later items down and a forward
             ' loop would skip the one after each removal.
             For iIndex = lstDepartments.Count - 1 To 0 Step -1
-                bHasActivity = DepartmentHasActivity(lstDepartments(iIndex))
+                bHasActivity = HideHoursForStaff(lstDepartments(iIndex))
                 If Not bHasActivity Then
                     lstDepartments.RemoveAt(iIndex)
                 End If
@@ -76,11 +76,11 @@ Partial Public Class frmEndOfDay_API_Faster
         Else
             ' Without per-department end of day, the list stays unfiltered and activity is judged
             ' for the whole site.
-            bHasActivity = SiteHasActivity()
+            bHasActivity = HideHoursForDay()
         End If
 
         TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(mTimesheetAPIv2_0, Cloud.Session.modSession.Username, _comodFiles.StaffAPI, lstDepartments, mtTimesheetStartDate, miDayIndexBase14, _roster, _clockTimes, ClockTimesAlternate, bHasActivity, False, _clockDay, _comodFiles.GarviDex, _comodFiles.SiteSettings, GetGroupAt(_comodFiles.Groups, mtTimesheetStartDate), Nothing)
-        RefreshShiftSelectors()
+        ClampShiftsToBusinessHours()
         RemoveOverlappingShifts(mTimesheetAPIv2_0, mtTimesheetStartDate.AddDays(miDayIndexBase14))
         ConfigureSalesGrid(True)
 
@@ -155,13 +155,13 @@ Partial Public Class frmEndOfDay_API_Faster
             SetNotesReadonly(DayIsConfirmed)
         End If
 
-        modDramerex.LoadSiteInfo(modDramerex.SiteCodeForDramerex(), Nothing)
-        _dailyNotes = modDramerex.GetDramerexDailyNotes(Cloud.Session.modSession.Username, "", RosterDate.Date, RosterDate.Date, True, _comodMain.BusinessHoursIncludeMidnight(_comodFiles.GarviDex))
+        modSportal.LoadSiteInfo(modSportal.SiteCodeForSportal(), Nothing)
+        _dailyNotes = modSportal.GetSportalDailyNotes(Cloud.Session.modSession.Username, "", RosterDate.Date, RosterDate.Date, True, _comodMain.BusinessHoursIncludeMidnight(_comodFiles.GarviDex))
         ' An empty list replaces Nothing so later lookups need no null check.
         If _dailyNotes Is Nothing Then
             _dailyNotes = New SortedList(Of Date, SortedList(Of String, String))
         End If
-        mStartUp.Enabled = True
+        tmrHidePanel.Enabled = True
     End Sub
 
     Protected Sub btnLockDay_Click(sender As Object, e As EventArgs)
@@ -200,10 +200,10 @@ Partial Public Class frmEndOfDay_API_Faster
         If ds Is Nothing Then Exit Sub
 
         ' This is the last column index, so the loop below includes it.
-        Dim iColumnCount As Integer = Me.dgSales.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
+        Dim iColumnCount As Integer = Me.grdSales.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
         Dim i As Integer = 0
         While i <= iColumnCount
-            Dim sDepCode As String = Me.dgSales.Columns(i).Name
+            Dim sDepCode As String = Me.grdSales.Columns(i).Name
 
             If ds.ContainsKey(sDepCode) Then
                 ' An empty filter means every department is shown.
@@ -212,14 +212,14 @@ Partial Public Class frmEndOfDay_API_Faster
                     Dim dPos As Double = 0.0
                     Try
                         ' On an exception dPos stays 0, so the new value is written.
-                        dPos = Val(Me.dgSales.Rows(0).Cells(i).Value)
+                        dPos = Val(Me.grdSales.Rows(0).Cells(i).Value)
                     Catch ex As Exception
                         REM added because if current user does not have rights to see particular
                         REM DEPARTMENTS, this should avoid an exception thrown ONLY, DOES NOT reset value
                     End Try
                     REM only change column if values differ
                     If Math.Round(dEpos, 4) <> Math.Round(dPos, 4) Then
-                        Me.dgSales.Rows(0).Cells(i).Value = Math.Round(dEpos, 4)
+                        Me.grdSales.Rows(0).Cells(i).Value = Math.Round(dEpos, 4)
                         Me.mbChanged = True
                     End If
                 End If
@@ -227,7 +227,7 @@ Partial Public Class frmEndOfDay_API_Faster
             i = i + 1
         End While
 
-        Me.dgSales.Refresh()
+        Me.grdSales.Refresh()
     End Sub
 
 #End Region

@@ -6,7 +6,7 @@ Namespace WelroDex
         Public WithEvents lblAccruals As System.Windows.Forms.Label
         Public WithEvents pnlStaffAccruals As System.Windows.Forms.Panel
         Public WithEvents grpStaffAccruals As System.Windows.Forms.GroupBox
-        Public WithEvents _pnlTimes As System.Windows.Forms.Panel
+        Public WithEvents pnlTimes As System.Windows.Forms.Panel
         Public WithEvents vscMain As System.Windows.Forms.VScrollBar
         Public WithEvents tipMain As System.Windows.Forms.ToolTip
         Public WithEvents tmrHidePanel As System.Windows.Forms.Timer

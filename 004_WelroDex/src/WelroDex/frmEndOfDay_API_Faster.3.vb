@@ -346,7 +346,7 @@ Partial Public Class frmEndOfDay_API_Faster
         If Not Global.AppSettings.ControlHelpers.CaptureInProgress Then
             ' The flag is True only while the saved option is applied. A saved value outside these
             ' three cases leaves every radio unchanged.
-            _loadingViewOption = True
+            mbInitialising = True
 
             Dim enmValue As modEnums.enmEndOfDayOpts = _comodFiles.LocOpts.Time.LastSelectedEndOfDayOption
 
@@ -362,7 +362,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
             End Select
 
-            _loadingViewOption = False
+            mbInitialising = False
         End If
 
         Dept = ""
@@ -415,14 +415,14 @@ Partial Public Class frmEndOfDay_API_Faster
                 With cmbShowDept
                     ' The handler is detached while the list is rebuilt so that clearing and
                     ' selecting the first entry do not fire it.
-                    RemoveHandler cmbShowDept.SelectedIndexChanged, AddressOf cmbShowDept_SelectedIndexChanged
+                    RemoveHandler cmbShowDept.SelectedIndexChanged, AddressOf RedrawClockTimes
                     .Items.Clear()
                     .Items.Add(LookupById(621808))
                     For intDept As Integer = 0 To _comodFiles.Depts.Items.Count - 1
                         .Items.Add(_comodFiles.Depts.Items(intDept).Name)
                     Next
                     .SelectedIndex = 0
-                    AddHandler cmbShowDept.SelectedIndexChanged, AddressOf cmbShowDept_SelectedIndexChanged
+                    AddHandler cmbShowDept.SelectedIndexChanged, AddressOf RedrawClockTimes
                 End With
             End If
         End If

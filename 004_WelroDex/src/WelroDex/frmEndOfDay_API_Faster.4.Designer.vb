@@ -17,7 +17,7 @@ Partial Class frmEndOfDay_API_Faster
     Public WithEvents pnlhidelabels As System.Windows.Forms.Panel
     Public WithEvents cmbShowDept As System.Windows.Forms.ComboBox
     Public WithEvents Label2 As System.Windows.Forms.Label
-    Public WithEvents _PictureBox1 As System.Windows.Forms.PictureBox
+    Public WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Public WithEvents txtSearch As System.Windows.Forms.TextBox
     Public WithEvents btnNextDay As System.Windows.Forms.Button
     Public WithEvents btnPreviousDay As System.Windows.Forms.Button

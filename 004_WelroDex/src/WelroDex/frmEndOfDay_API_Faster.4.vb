@@ -210,7 +210,7 @@ Partial Public Class frmEndOfDay_API_Faster
             Me.RefreshMe(True)
         End If
 
-        Dim tlGroups As List(Of String) = Me.GetSelectedDepartments()
+        Dim tlGroups As List(Of String) = Me.GetEndofDayFilteredDepts()
 
         Dim tbAdd As Boolean = False
 
@@ -218,7 +218,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
             ' Counts down because departments without shifts are removed while looping.
             For i As Integer = tlGroups.Count - 1 To 0 Step -1
-                tbAdd = Me.DepartmentHasShifts(tlGroups(i))
+                tbAdd = Me.HideHoursForStaff(tlGroups(i))
                 If tbAdd = False Then
                     tlGroups.RemoveAt(i)
                 End If
@@ -227,14 +227,14 @@ Partial Public Class frmEndOfDay_API_Faster
             ' tbAdd is true if at least one department with shifts remains.
             If tlGroups.Count > 0 Then tbAdd = True
         Else
-            tbAdd = Me.DayHasShifts()
+            tbAdd = Me.HideHoursForDay()
         End If
 
         ' The day is filled first, then the roster is applied, and overlapping splits are pruned
         ' last, so splits added by either step are pruned as well.
         TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(Me.mTimesheetAPIv2_0, WelroDex.Cloud.Session.modSession.Username, _comodFiles.StaffAPI, tlGroups, Me.mtTimesheetStartDate, Me.miDayIndexBase14, Me._roster, Me._clockTimes, Me.ClockTimesAlternate, tbAdd, False, Me._clockDay, _comodFiles.GarviDex, _comodFiles.SiteSettings, _comodFiles.Groups.GetPayGroupAt(Me.mtTimesheetStartDate), Nothing)
 
-        Me.ApplyRosterToDay()
+        Me.ClampShiftsToBusinessHours()
 
         RemoveOverlappingShifts(Me.mTimesheetAPIv2_0, Me.mtTimesheetStartDate.AddDays(Me.miDayIndexBase14))
         Me.ConfigureSalesGrid(False)

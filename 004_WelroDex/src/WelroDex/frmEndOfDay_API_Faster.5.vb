@@ -191,7 +191,7 @@ Partial Public Class frmEndOfDay_API_Faster
                 _pnlTimes.Height -= 24
                 grdSales.Top -= 22
                 grdSales.Height += 22
-                Me.VScrollBar1.Height -= 22
+                Me.vscMain.Height -= 22
             End If
         End If
 

@@ -8,10 +8,10 @@ Partial Public Class frmEndOfDay_API_Faster
     Private Function HideHoursForStaff(ByVal sStaffCode As String) As Boolean
         Dim bResult As Boolean
 
-        ' Hours are shown when the day is confirmed or when Item is set for this day and staff.
+        ' Hours are shown when the day is confirmed or saved as incomplete for this staff.
         If DayIsConfirmed Then
             bResult = False
-        ElseIf Me.Item(miDayIndexBase14, sStaffCode) Then
+        ElseIf Me.DayIsSavedAsIncomplete(miDayIndexBase14, sStaffCode) Then
             bResult = False
         Else
             bResult = True
@@ -24,7 +24,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
         If DayIsConfirmed Then
             bResult = False
-        ElseIf Me.Item(miDayIndexBase14) Then
+        ElseIf Me.DayIsSavedAsIncomplete(miDayIndexBase14) Then
             bResult = False
         Else
             bResult = True
@@ -127,9 +127,9 @@ Partial Public Class frmEndOfDay_API_Faster
         nColumn = CInt(strip.Name.Split("_"c)(1))
         shift = CType(strip.ShiftRef, Core.Timesheet.Shift)
         ' For example, 450 minutes gives 7.5 hours.
-        dWorkedInDay = shift.Minutes / 60
-        If hideHours.Checked = True Then
-            ' With hideHours checked, the shift total is ignored. Hours are summed again from the
+        dWorkedInDay = TimesheetUtilsv2_0._Shift.modAPIShift.TotalMinutesInclRoles(shift) / 60
+        If chkOnlyShowWorkedHours.Checked = True Then
+            ' With chkOnlyShowWorkedHours checked, the shift total is ignored. Hours are summed again from the
             ' splits, leaving out splits whose role is in ExcludedRoles.
             dWorkedInDay = 0
             'This is to override the day shift department hours calculation

@@ -194,7 +194,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
         If pGroup.AccrualsForGroup(StaffMember.PayGroup).Count <= 0 Then Exit Sub
 
-        empAccrual = CType(AdjustedAccrual(AccrualStore, miDayIndexBase14, StaffMember, staffmembers, pGroup, mtTimesheetStartDate), modAccruals.EmployeeAccrual)
+        empAccrual = CType(modAccruals.GetAccrualsForIndividualEmployeeOnSpecificDate(AccrualStore, miDayIndexBase14, StaffMember, staffmembers, pGroup, mtTimesheetStartDate), modAccruals.EmployeeAccrual)
         If empAccrual.AccrualValues Is Nothing Then Exit Sub
 
         iEndOfAccrualsArray = empAccrual.AccrualValues.Count - 1

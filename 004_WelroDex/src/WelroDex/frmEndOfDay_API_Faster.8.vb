@@ -13,7 +13,7 @@ Partial Public Class frmEndOfDay_API_Faster
         lShift.StaffCode = CStr(ClockLabels(index).Tag)
 
         ' The day is the timesheet start date plus miDayIndexBase14 days.
-        lApiTimesheetShiftList = CType(mTimesheetAPIv2_0.Days.At(mtTimesheetStartDate.AddDays(miDayIndexBase14)), ObsaTo.Core.Timesheet.Day).Shifts
+        lApiTimesheetShiftList = mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).Shifts
         lApiTimesheetShiftList.Add(lShift)
         pShift = lShift
         ' The strip's Tag stores the position of the shift just appended to that day's Shifts
@@ -109,13 +109,13 @@ Partial Public Class frmEndOfDay_API_Faster
         lsStaffCode = CStr(ClockLabels(index).Tag)
         If lStrip Is Nothing Then Exit Sub
 
-        lClockIndex = cb.IsPointOverClock(e.X)
+        lClockIndex = cb.PointIsOverClockIndex(e.X)
         If lClockIndex = -1 Then Exit Sub
 
         ' Day indexes 7 to 13 fall in the second week of a fortnightly timesheet and use the
         ' alternate clock set. For example, index 9 edits ClockTimesAlternate, while index 3 edits
         ' _clockTimes.
-        If _comodFiles.GarviDex.IsFortnightlyTimesheet(mtTimesheetStartDate, mtTimesheetEndDate) AndAlso (miDayIndexBase14 > 6) Then 'Second week of a fortnightly timesheet
+        If IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate) AndAlso (miDayIndexBase14 > 6) Then 'Second week of a fortnightly timesheet
             EditClockTime(lsStaffCode, lClockIndex, lStrip, ClockTimesAlternate)
         Else
             EditClockTime(lsStaffCode, lClockIndex, lStrip, _clockTimes)

@@ -288,7 +288,7 @@ CheckReadOnly:
         ' For example, index 5 reads the timesheet day at start plus 4.
         dt = mtTimesheetStartDate.AddDays(miDayIndexBase14 - 1)
 
-        indx = IndexOfDayShift(mTimesheetAPIv2_0.Days(dt), sCode)
+        indx = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(mTimesheetAPIv2_0.Days(dt), sCode)
         If indx = -1 Then Return sh
 
         tsShift = mTimesheetAPIv2_0.Days(dt).Shifts(indx)
@@ -323,7 +323,7 @@ CheckReadOnly:
         If miDayIndexBase14 <> If(IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), 13, 6) Then
             dtNext = mtTimesheetStartDate.AddDays(miDayIndexBase14 + 1)
 
-            iShiftIndex = IndexOfDayShift(mTimesheetAPIv2_0.Days(dtNext), sCode)
+            iShiftIndex = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(mTimesheetAPIv2_0.Days(dtNext), sCode)
             If iShiftIndex = -1 Then Return shRoster
 
             nextSh = mTimesheetAPIv2_0.Days(dtNext).Shifts(iShiftIndex)

@@ -185,5 +185,38 @@ Partial Public Class frmEndOfDay_API_Faster
     Friend Shared Function GetTimesheetStartDate(ByVal target As Object) As Date
         Return DirectCast(target, Core.TimesheetListItem).StartDate
     End Function
+
+    Friend Shared Function GetAltRowColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.ALT_ROW
+    End Function
+
+    Friend Shared Function GetControlTextColor() As Color
+        Return SystemColors.ControlText
+    End Function
+
+    Friend Shared Function GetRebrandBackground() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+    End Function
+
+    Friend Shared Function IsAdminUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function IsSystemEngineerLoggedIn(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function IsFortnightlyTimesheet(ByVal garviDex As Object, ByVal startDate As Date, ByVal endDate As Date) As Boolean
+        Return Global.WelroDex._comodMain.FortnightlyTimesheetFromDates(DirectCast(garviDex, Global.WelroDex.clGarviDexSettings), startDate, endDate)
+    End Function
+
+    Friend Shared Function IsRebrandDarkMode() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
 End Class
 End Namespace

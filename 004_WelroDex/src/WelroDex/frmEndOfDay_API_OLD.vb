@@ -248,7 +248,7 @@ Partial Public Class frmEndOfDay_API
         dt = mtTimesheetStartDate.AddDays(miDayIndexBase14)
 
         ' The cost is shown only in compact view and only to users who may see financials.
-        If Me.IsCompact AndAlso _comodFiles.Access(enumUserPerm.SEE_FINANCIALS) = True Then
+        If Me.IsCompact AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) = True Then
             ' The font size marks which layout is in use, so the 5 pixel move happens once per
             ' switch and not on every refresh.
             If Me.lblDailyHours.Font.Size = 12 Then

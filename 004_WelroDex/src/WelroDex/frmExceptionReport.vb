@@ -64,5 +64,13 @@ Partial Class frmExceptionReport
     Friend Shared Function GetTotalMinutes(ByVal target As Object) As Integer
         Return DirectCast(target, clSubmitted.clDay).TotalMinutes
     End Function
+
+    Friend Shared Function FormatTime(ByVal time As Object) As Object
+        Return DirectCast(time, Global.WelroDex.clTime).ToString()
+    End Function
+
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
 End Class
 End Namespace

@@ -340,5 +340,8 @@ Partial Class frmExportStaffToXL
 
     End Sub
 
+    Friend Shared Function ConvertToPrintingStaff(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
 End Class
 End Namespace

@@ -79,7 +79,7 @@ Partial Public Class frmImportAccruals
                 ErrorRows = 0
                 ErrorList = New List(Of String)
                 AccrCodeList = New List(Of String)
-                LoopEnd = UctGridConvertedData.Rows.Count - 1
+                LoopEnd = UctGridConvertedData.usrRows.Count - 1
 
                 ' Every row goes into exactly one of the two lists. Keys are built from mode,
                 ' stage and row tag, then lowercased, so keys differing only in case count once.
@@ -89,7 +89,7 @@ Partial Public Class frmImportAccruals
                         sErrorKey = CStr(UctGridConvertedData(ImportMode, rowIndex).Value)
                         sErrorKey = CStr(sErrorKey & UctGridConvertedData(ImportStage, rowIndex).Value)
                         sErrorKey = CStr(sErrorKey & UctGridConvertedData(ImportStage, rowIndex).Value)
-                        sErrorKey = CStr(sErrorKey & UctGridConvertedData.Rows(rowIndex).Tag)
+                        sErrorKey = CStr(sErrorKey & UctGridConvertedData.usrRows(rowIndex).Tag)
                         sErrorKey = sErrorKey.ToLower()
                         If Not ErrorList.Contains(sErrorKey) Then
                             ErrorList.Add(sErrorKey)
@@ -98,7 +98,7 @@ Partial Public Class frmImportAccruals
                         sAccrKey = CStr(UctGridConvertedData(ImportMode, rowIndex).Value)
                         sAccrKey = CStr(sAccrKey & UctGridConvertedData(ImportStage, rowIndex).Value)
                         sAccrKey = CStr(sAccrKey & UctGridConvertedData(ImportStage, rowIndex).Value)
-                        sAccrKey = CStr(sAccrKey & UctGridConvertedData.Rows(rowIndex).Tag)
+                        sAccrKey = CStr(sAccrKey & UctGridConvertedData.usrRows(rowIndex).Tag)
                         sAccrKey = sAccrKey.ToLower()
                         If Not AccrCodeList.Contains(sAccrKey) Then
                             AccrCodeList.Add(sAccrKey)

@@ -99,7 +99,7 @@ Partial Public Class frmImportAccruals
         For i As Integer = 0 To UctGridConvertedData.usrRows.Count - 1
             ' Writes "True" or "False" into the tick column of every row before the shared handler
             ' runs.
-            UctGridConvertedData.ValueGrid(0, i).Value = chkCheckUncheckAll.Checked.ToString
+            UctGridConvertedData.usrCells(0, i).Value = chkCheckUncheckAll.Checked.ToString
         Next
         CheckUncheckAllRows(sender, e)
     End Sub
@@ -124,7 +124,7 @@ Partial Public Class frmImportAccruals
         For i As Integer = 0 To UctGridConvertedData.usrRows.Count - 1
             ' Any row holding this value clears the header box; an empty grid counts as fully
             ' ticked.
-            If UctGridConvertedData.ValueGrid(0, i).Value = GetResourceString(166862) Then
+            If UctGridConvertedData.usrCells(0, i).Value = GetResourceString(166862) Then
                 chkCheckUncheckAll.Checked = False
             Else
                 checkedRows += 1

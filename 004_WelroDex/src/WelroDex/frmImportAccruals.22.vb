@@ -361,10 +361,6 @@ Partial Class frmImportAccruals
         Return Global.WelroDex.clsGenericAccrImport.GetColumnCount(columns)
     End Function
 
-    Friend Shared Function GetColumnName(ByVal column As Object) As Object
-        Return Global.CompilerShims.RosterHelpers.GetColumnName(column)
-    End Function
-
     Friend Shared Function GetComboItems(ByVal target As Object) As Object
         Return Global.WelroDex.frmLorvoNoConfig.GetComboItems(target)
     End Function
@@ -515,6 +511,51 @@ Partial Class frmImportAccruals
 
     Friend Shared Function GetGridRows(ByVal grid As Object) As Object
         Return Global.WelroDex.clsGenericAccrImport.GetGridRows(grid)
+    End Function
+
+    Friend Shared Function GetUsrRows(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid).usrRows
+    End Function
+
+    Friend Shared Sub ClearRowAddInfo(ByVal rows As Object)
+        DirectCast(rows, Global.WelroDex.uctGrid.rowAddInfo).Clear()
+    End Sub
+
+    Friend Shared Function GetColumnAt(ByVal columns As Object, ByVal index As Integer) As Object
+        Return DirectCast(columns, C1.Win.C1FlexGrid.ColumnCollection)(index)
+    End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetXmlNodeAt(ByVal nodes As Object, ByVal index As Integer) As Object
+        Return DirectCast(nodes, Xml.XmlNodeList)(index)
+    End Function
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function ConvertStaffListForPrinting(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Shared Function GetChildNodes(ByVal target As Object) As Object
+        Return DirectCast(target, Xml.XmlNode).ChildNodes
+    End Function
+
+    Friend Shared Function GetPayrollPassword(ByVal settings As Object) As Object
+        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).Password
+    End Function
+
+    Friend Shared Function GetSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Function GetColumnName(ByVal target As Object) As Object
+        Return DirectCast(target, C1.Win.C1FlexGrid.Column).Name
     End Function
 End Class
 End Namespace

@@ -286,5 +286,14 @@ Partial Public Class frmImportAccruals
 
     End Sub
 
+    ''' <summary>
+    ''' Constructor for the import of one site's accruals: the site index and name are fixed.
+    ''' </summary>
+    Public Sub New(ByVal RunningParallel As Boolean, ByVal GarvidexSettings As clGarviDexSettings, ByVal Mappings As clGlobalSettings, ByVal SiteIndex As Integer, ByVal SiteName As String)
+        Me.New(RunningParallel, GarvidexSettings, Mappings)
+        miSiteIndex = SiteIndex
+        msSiteName = SiteName
+    End Sub
+
 End Class
 End Namespace

@@ -129,7 +129,7 @@ Partial Public Class frmImportAccruals
 
     If ColourNormaliser.DesignModeChecker.IsRunningInDesigner(Me) Then Exit Sub
 
-    FormTools.FormHelpers.SkinFormAndFitScreen(Me, True)
+    Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
 
     ' Multi-site imports and Ascender do not read staff, pay groups or balances here.
     If Not MultiSiteImport AndAlso _garviDexSettings.PayrollFormat <> enmPayrollFormat.ASCENDER Then

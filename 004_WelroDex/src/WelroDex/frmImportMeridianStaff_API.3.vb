@@ -86,6 +86,13 @@ Partial Public Class frmImportMeridianStaff_API
     Private _canEditStaff As Boolean = False
     Private _softwareSettings As clGarviDexSettings = Nothing
 
+    ''' <summary>
+    ''' The staff import without pay groups to import.
+    ''' </summary>
+    Sub New(ByVal RunningParallel As Boolean, ByVal GarvidexSettings As clGarviDexSettings, Mappings As clGlobalSettings)
+        Me.New(New SortedList(Of String, clGroups), RunningParallel, GarvidexSettings, Mappings)
+    End Sub
+
     Sub New(ByVal AwardDetails As SortedList(Of String, clGroups), ByVal RunningParallel As Boolean, ByVal GarvidexSettings As clGarviDexSettings, Mappings As clGlobalSettings)
 
         InitializeComponent()

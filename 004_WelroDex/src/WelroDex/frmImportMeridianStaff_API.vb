@@ -74,5 +74,27 @@ Partial Public Class frmImportMeridianStaff_API
     Friend Shared Function GetFileToImportTextBox(ByVal target As Object) As Object
         Return Global.WelroDex.frmImportAccruals.GetFileToImportTextBox(target)
     End Function
+
+    Friend Shared Function IsSystemEngineerLoggedIn(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function ShowMessage(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function DoubleQuote(ByVal utils As Object, ByVal value As Object) As Object
+        Return DirectCast(utils, Global.WelroDex.Utils).Dquote(CStr(value))
+    End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
 End Class
 End Namespace

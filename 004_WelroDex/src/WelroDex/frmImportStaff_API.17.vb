@@ -46,7 +46,7 @@ Partial Public Class frmImportStaff_API
         ' earlier run never pile up.
         With Me.UctGridConvertedData
             .usrRows.Clear()
-            With .cmbGridCombo(.ComboColIndex(ComboCols.pay_group))
+            With .usrColumns(10).ComboList
                 .Populate(PayGroupNames)
             End With
         End With
@@ -234,7 +234,7 @@ Partial Public Class frmImportStaff_API
 
         With Me.UctGridConvertedData
             .usrRows.Clear()
-            With .cmbGridCombo(.ComboColIndex(ComboCols.pay_group))
+            With .usrColumns(10).ComboList
                 .Populate(PayGroupNames)
             End With
         End With

@@ -31,7 +31,7 @@ Partial Public Class frmImportStaff_API
 
         ' Column 3 is shown only to users with the admin financials permission, system engineers
         ' or admins.
-        UctGridConvertedData.usrColumns(3).Visible = _comodFiles.Access.HasPermTo(enumUserPerm.SEE_ADMIN_FINANCIALS) OrElse _comodFiles.Access.IsSystemEngineer OrElse _comodFiles.Access.IsAdmin()
+        UctGridConvertedData.usrColumns(3).Visible = _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) OrElse _comodFiles.Access.IsSystemEngineer OrElse _comodFiles.Access.IsAdmin()
         ' This also ends the busy display, so it must run after loading finishes or the form stays
         ' disabled.
         pbrXero.Visible = False
@@ -216,7 +216,7 @@ Partial Public Class frmImportStaff_API
         Dim intUpdateCol As Integer
         Dim intMaxRow As Integer
 
-        intMaxRow = UctGridConvertedData.Rows.Count - 1
+        intMaxRow = UctGridConvertedData.usrRows.Count - 1
 
         For intRow = 0 To intMaxRow
 

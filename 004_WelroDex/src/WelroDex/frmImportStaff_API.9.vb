@@ -78,10 +78,10 @@ Namespace WelroDex
                 Exit Sub
             End If
 
-            UctGridConvertedData.rowAddInfo.Clear()
-            UctGridConvertedData.Cols(10).ComboList.Items.Clear()
+            UctGridConvertedData.usrRows.Clear()
+            UctGridConvertedData.usrColumns(10).ComboList.Items.Clear()
             ' Refilled on each import so the list matches the current pay groups.
-            UctGridConvertedData.Cols(10).ComboList.Populate(PayGroupNames)
+            UctGridConvertedData.usrColumns(10).ComboList.Populate(PayGroupNames)
 
             ' Keys and Values of one Dictionary enumerate in the same order, so index tmpStaffRow
             ' pairs each employee with their own payroll details.

@@ -274,5 +274,37 @@ Partial Public Class frmImportStaff_API
     Friend Shared Function GetCellValue(ByVal target As Object) As Object
         Return DirectCast(target, uctGrid.cellInfo).Value
     End Function
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetGridColumn(ByVal grid As Object, ByVal index As Integer) As Object
+        Return DirectCast(grid, Global.WelroDex.uctGrid).usrColumns(index)
+    End Function
+
+    Friend Shared Function GetGridRows(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid).rows
+    End Function
+
+    Friend Shared Function ShowMessageWithCaption(ByVal owner As Object, ByVal text As Object, ByVal caption As Object) As DialogResult
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption))
+    End Function
+
+    Friend Shared Function GetPayrollPassword(ByVal settings As Object) As Object
+        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).Password
+    End Function
+
+    Friend Shared Function GetPayrollUserId(ByVal settings As Object) As Object
+        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).UserID
+    End Function
+
+    Friend Shared Function GetSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
 End Class
 End Namespace

@@ -108,5 +108,17 @@ Partial Public Class frmJobsByRole
     Friend Shared Function IsSystemEngineer(ByVal target As Object) As Boolean
         Return DirectCast(target, clAccess).IsSystemEngineer
     End Function
+
+    Friend Shared Function TimeToString(ByVal time As Object) As Object
+        Return DirectCast(time, Global.WelroDex.clTime).ToString()
+    End Function
+
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function FindDepartmentIndex(ByVal departments As Object, ByVal name As Object) As Integer
+        Return DirectCast(departments, Global.WelroDex.clGarviDexSettings.clDepartments).IndexOf(CStr(name))
+    End Function
 End Class
 End Namespace

@@ -122,7 +122,7 @@ Partial Class frmLeave
         Me._calMain._DaysAcross = 14
         Me._calMain._DaysDown = 10
         Me._calMain._StartDate = New Date(2013, 1, 18, 0, 0, 0, 0)
-        Me._calMain._DateFormat = ""
+        Me._calMain.DateFormat = ""
         Me._calMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me._calMain.Font = New System.Drawing.Font("Tahoma", 8.25!)
         Me._calMain.Location = New System.Drawing.Point(3, 3)
@@ -130,7 +130,7 @@ Partial Class frmLeave
         Me._calMain.Name = "_calMain"
         Me._calMain.Size = New System.Drawing.Size(842, 462)
         Me._calMain.TabIndex = 2
-        Me._calMain._UseNewLook = False
+        Me._calMain.UseNewLook = False
         '
         'tpRequests
         '

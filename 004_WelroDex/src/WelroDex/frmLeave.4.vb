@@ -4,6 +4,12 @@ Partial Public Class frmLeave
 
     Public WithEvents dtLeaveFrom As System.Windows.Forms.DateTimePicker
 
+    ' The type and hours columns of the staff leave summary; the summary is sorted on the column
+    ' its subtotals group by.
+    Private Const gcTYPE As String = "Type"
+    Private Const gcHOURS As String = "Hours"
+    Private Const ACL_ID As String = GlobalConstants.STAFF_ID
+
     ''' <summary>
     ''' Opens the new-leave dialog for the chosen cell dates. The grid reloads whether the dialog is
     ''' confirmed or cancelled, but not when there is no staff to offer.
@@ -14,7 +20,7 @@ Partial Public Class frmLeave
         frm = New frmLeaveSpecific(cellStartDate, cellEndDate, Me, "", "", GlobalConstants.NEW_LEAVE_ID, False)
         ' An empty staff list leads to this message and an early exit, so nothing is rebuilt or
         ' reloaded.
-        If frm.cboStaff.Items.Count = 0 Then
+        If frm.cboStaff.Count = 0 Then
             MessageBox.Show(Me, "This leave has already been requested", "Leave request", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -131,7 +137,7 @@ Partial Public Class frmLeave
                     oLeaveDates = _comodMain.gLeaveDates.getLeaveFromStaffCode(sCode)
                     For Each oLeaveDate In oLeaveDates
                         If oLeaveDate.getDateOfLeave < dStartDate Then Continue For
-                        lRoleList = oLeaveDate.ShiftStruct.ContainedSplits
+                        lRoleList = oLeaveDate.getLeaveShiftStruct.ContainedSplits
                         lRoleList.Sort(AddressOf clRoster.SplitComparitor)
                         ' One row per split, so the same LeaveValue repeats on every split row of
                         ' a date.
@@ -143,7 +149,7 @@ Partial Public Class frmLeave
                             drSummary(GlobalConstants.LEAVES) = oLeaveDate.LeaveValue
                             drSummary(gcTYPE) = ls.Span.ToString
                             ' Minutes become hours, for example a span of 7:30 is 450 / 60 = 7.5.
-                            drSummary(gcHOURS) = ls.Span.TotalMinutes / 60
+                            drSummary(gcHOURS) = ls.Span.Minutes / 60
                             dtSummary.Rows.Add(drSummary)
                         Next
                     Next

@@ -49,7 +49,7 @@ Partial Public Class frmLeave
                 ' The staff code comparison is case-sensitive. The loop stops at the first
                 ' matching leave entry.
                 OnLeave = Date.Compare(_comodMain.gLeaveDates(leav).getDateOfLeave, day) >= 0 And _
-                    Date.Compare(_comodMain.gLeaveDates(leav).getEndDate, lastDay) <= 0 And _
+                    Date.Compare(_comodMain.gLeaveDates(leav).getDateOfLeave, lastDay) <= 0 And _
                     String.Compare(_comodMain.gLeaveDates(leav).getStaffCode, App.RosterHelpers.CurrentStaff(emp).Code, False) = 0
                 If OnLeave Then
                     StaffName = StaffName & StringTable.StringTable.GetMessageText(771206)
@@ -217,5 +217,35 @@ Partial Public Class frmLeave
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Reads a date from a portal data row; an empty cell gives Date.MinValue.
+    ''' </summary>
+    Private NotInheritable Class M
+        Public Shared Function GetDateValue(ByVal value As Object) As Date
+            If value Is Nothing OrElse IsDBNull(value) Then Return Date.MinValue
+            Return CDate(value)
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The work the progress dialog runs after leave requests are changed: the portal commands
+    ''' queued by those changes are sent.
+    ''' </summary>
+    Private NotInheritable Class DelegateCache
+        Public Shared ReadOnly Instance As New DelegateCache
+
+        Public Sub RunBatchOne()
+            modSportal.ProcessBatchCommands()
+        End Sub
+
+        Public Sub RunBatchCheckOne()
+            RunBatchOne()
+        End Sub
+
+        Public Sub RunBatchTwo()
+            RunBatchOne()
+        End Sub
+    End Class
 End Class
 End Namespace

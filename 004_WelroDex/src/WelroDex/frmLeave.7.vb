@@ -17,7 +17,7 @@ Partial Public Class frmLeave
 
         Try
             ' The last selected date is the end; the export runs from Now up to it.
-            eDate = gLeaveDates(gLeaveDates.Count - 1)
+            eDate = gLeaveDates(gLeaveDates.Count - 1).getDateOfLeave
             Dim exportvcal As frmExportVcal = New frmExportVcal(Now, eDate, Me.chkIncludeUnavailability.Checked, True)
             Helpers2.SkinModule.SkinFormAndFitScreen(exportvcal, True)
             exportvcal.ShowDialog()
@@ -117,7 +117,7 @@ Partial Public Class frmLeave
 
         Me.grdRequests.Cols(0).Visible = False
         clPrint = New clGridPrint(Me.grdRequests, App.RosterHelpers.DefaultSiteName & StringTable.StringTable.GetMessageText(772618), "Leave Planner", True, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0)
-        clPrint.PrintGrid()
+        clPrint.Print()
         Me.grdRequests.Cols(0).Visible = True
 
 

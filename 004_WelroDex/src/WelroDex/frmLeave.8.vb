@@ -168,7 +168,7 @@ Partial Public Class frmLeave
             If sl.ContainsKey(key) Then
                 Users = sl(key)
                 For Each u As String In Users.Keys
-                    Username = String.Concat("     ", App.RosterHelpers.CodeNameFormatter.FullNameFromCode(u, True, True, True, False))
+                    Username = String.Concat("     ", App.RosterHelpers.CurrentStaff.FullNameFromCode(u, True, True, True, False))
                     Username = String.Concat(Username, "", RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(modSession.Username, u), "")
                     Username = String.Concat(Username, "From ", Users(u)(0).ToString("dd MMM yyyy"))
                     ' A single date shows only "From". Otherwise the last list entry is shown as

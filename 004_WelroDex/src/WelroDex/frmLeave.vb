@@ -232,5 +232,21 @@ Partial Public Class frmLeave
     Friend Shared Function GetStaffCode(ByVal target As Object) As Object
         Return DirectCast(target, clsLeaveDate).getStaffCode
     End Function
+
+    Friend Shared Function GetSportalSiteCode() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
+
+    Friend Shared Function GetLeaveDate(ByVal leaveDate As Object) As Date
+        Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getDateOfLeave
+    End Function
+
+    Friend Shared Function GetStaffIndex(ByVal staff As Object, ByVal staffCode As Object, ByVal includeTerminated As Boolean) As Integer
+        Return DirectCast(staff, Global.WelroDex.clStaff).IndexOf(CStr(staffCode), includeTerminated)
+    End Function
+
+    Friend Shared Function IsSystemEngineerAccess(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
 End Class
 End Namespace

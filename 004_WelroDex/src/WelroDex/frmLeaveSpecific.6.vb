@@ -71,7 +71,7 @@ Namespace WelroDex
                             ' A match needs both the same date and the same staff code; a date
                             ' alone can belong to several staff.
                             If CompareLeaveDate.getDateOfLeave = CurrentLeaveStartDate.getDateOfLeave Then
-                                If CompareLeaveDate.StaffCode = CurrentLeaveStartDate.StaffCode Then
+                                If CompareLeaveDate.getStaffCode = CurrentLeaveStartDate.getStaffCode Then
                                     MatchedReqId = CInt(CompareLeaveDate.ReqId)
                                     WasFound = True
                                     ' An equal match does not leave the loop, so the search goes

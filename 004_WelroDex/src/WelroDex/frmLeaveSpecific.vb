@@ -105,5 +105,41 @@ Partial Public Class frmLeaveSpecific
     Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
         Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
     End Function
+
+    Friend Shared Function ReadSelectedKey(ByVal target As Object) As Object
+        Return DirectCast(target, uctSortedCombo).SelectedKey
+    End Function
+
+    Friend Shared Function GetCurrentDateValue() As Date
+        Return Today
+    End Function
+
+    Friend Shared Function GetMaroonColor() As Color
+        Return Color.Maroon
+    End Function
+
+    Friend Shared Function ReadClearMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStrip).tsmiClear
+    End Function
+
+    Friend Shared Function ReadCutMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStrip).tsmiCut
+    End Function
+
+    Friend Shared Function ReadLeaveShiftStruct(ByVal target As Object) As Object
+        Return DirectCast(target, clsLeaveDates.clsLeaveDate).getLeaveShiftStruct
+    End Function
+
+    Friend Shared Function ReadPasteMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStrip).tsmiPaste
+    End Function
+
+    Friend Shared Function ReadStaffCode(ByVal target As Object) As Object
+        Return DirectCast(target, clsLeaveDates.clsLeaveDate).getStaffCode
+    End Function
+
+    Friend Shared Function ReadToolTip(ByVal target As Object) As Object
+        Return DirectCast(target, frmLeaveSpecific).MainToolTip
+    End Function
 End Class
 End Namespace

@@ -411,5 +411,13 @@ Partial Public Class frmManualRoster
     Friend Shared Function GetGridRows(ByVal grid As Object) As Object
         Return Global.WelroDex.clsGenericAccrImport.GetGridRows(grid)
     End Function
+
+    Friend Shared Function GetCellStyleByName(ByVal styles As Object, ByVal name As Object) As Object
+        Return DirectCast(styles, C1.Win.C1FlexGrid.CellStyleCollection)(CStr(name))
+    End Function
+
+    Friend Shared Function GetGridUserData(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer) As Object
+        Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).GetUserData(row, col)
+    End Function
 End Class
 End Namespace

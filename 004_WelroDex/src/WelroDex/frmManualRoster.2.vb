@@ -74,18 +74,18 @@ Partial Public Class frmManualRoster
         '
         'cmbDepts
         '
-        Me.cmbDepts.AllowResizing = True
-        Me.cmbDepts.CheckOnClick = True
-        Me.cmbDepts.CollapsedHeight = 22
+        Me.cmbDepts._AllowResizing = True
+        Me.cmbDepts._CheckOnClick = True
+        Me.cmbDepts._CollapsedHeight = 22
         Me.cmbDepts._DelaySelectedIndexChangeUntilCollapse = False
-        Me.cmbDepts.EmptyListText = StringTable.StringTable.GetMessageText(23240)
+        Me.cmbDepts._EmptylistText = StringTable.StringTable.GetMessageText(23240)
         Me.cmbDepts._ForceBorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.cmbDepts.InitialDropDownCount = 10
+        Me.cmbDepts._InitialDropDownItemsCount = 10
         Me.cmbDepts._MimicDropDownSingleSelect = False
-        Me.cmbDepts.SelectedIndex = -1
-        Me.cmbDepts.SelectedItem = Nothing
+        Me.cmbDepts._SelectedIndex = -1
+        Me.cmbDepts._SelectedItem = Nothing
         Me.cmbDepts._ShowSelectAll = True
-        Me.cmbDepts.Sorted = True
+        Me.cmbDepts._SortedList = True
         Me.cmbDepts.DataSource = Nothing
         Me.cmbDepts.DisplayMember = ""
         Me.cmbDepts.LoadingData = False
@@ -98,18 +98,18 @@ Partial Public Class frmManualRoster
         '
         'cmbSites
         '
-        Me.cmbSites.AllowResizing = True
-        Me.cmbSites.CheckOnClick = True
-        Me.cmbSites.CollapsedHeight = 22
+        Me.cmbSites._AllowResizing = True
+        Me.cmbSites._CheckOnClick = True
+        Me.cmbSites._CollapsedHeight = 22
         Me.cmbSites._DelaySelectedIndexChangeUntilCollapse = False
-        Me.cmbSites.EmptyListText = CStr(LookupString(23240))
+        Me.cmbSites._EmptylistText = CStr(LookupString(23240))
         Me.cmbSites._ForceBorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.cmbSites.InitialDropDownCount = 10
+        Me.cmbSites._InitialDropDownItemsCount = 10
         Me.cmbSites._MimicDropDownSingleSelect = False
-        Me.cmbSites.SelectedIndex = -1
-        Me.cmbSites.SelectedItem = Nothing
+        Me.cmbSites._SelectedIndex = -1
+        Me.cmbSites._SelectedItem = Nothing
         Me.cmbSites._ShowSelectAll = True
-        Me.cmbSites.Sorted = True
+        Me.cmbSites._SortedList = True
         Me.cmbSites.DataSource = Nothing
         Me.cmbSites.DisplayMember = ""
         Me.cmbSites.LoadingData = False

@@ -17,6 +17,16 @@ Public Class frmMeridian
 
 #End Region
 
+    ''' <summary>
+    ''' The Meridian employee-type mappings of Mappings, for the payroll format given.
+    ''' </summary>
+    Public Sub New(ByVal RunningParallel As Boolean, ByVal PayrollFormat As enmPayrollFormat, ByVal Mappings As clGlobalSettings)
+        InitializeComponent()
+        Me.RunningParallel = RunningParallel
+        Me.PayrollFormat = PayrollFormat
+        Me.Mappings = Mappings
+    End Sub
+
 #Region "Form Events"
 
     Private Sub frmMeridian_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown

@@ -535,5 +535,13 @@ Partial Class frmMultiSiteTimeSheets
     Friend Shared Function GetDayTotalMinutes(ByVal target As Object) As Integer
         Return DirectCast(target, clSubmitted.clDay).TotalMinutes
     End Function
+
+    Friend Shared Function FormatTimeText(ByVal time As Object) As Object
+        Return DirectCast(time, Global.WelroDex.clTime).ToString()
+    End Function
+
+    Friend Shared Function GetCurrentTimestamp() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
 End Class
 End Namespace

@@ -34,7 +34,7 @@ Partial Public Class frmNewComboPopup
 
         fpnlList.Visible = True
 
-        Me.NewTitleBar1.Title = Language.GetText(443332)
+        Me.NewTitleBar1.Text = Language.GetText(443332)
     End Sub
     Public Sub ClearOldControls()
         For i = 0 To ControlList.Count - 1

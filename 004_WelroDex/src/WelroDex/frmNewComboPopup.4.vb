@@ -274,6 +274,78 @@ Namespace WelroDex
 
 #End Region
 
+#Region " Filter "
+
+    ''' <summary>
+    ''' What one filter pass works on: the popup and the upper-cased text typed in its filter box.
+    ''' </summary>
+    Private NotInheritable Class FilterContext
+      Public PopupForm As frmNewComboPopup
+      Public FilterText As String = ""
+
+      Public Sub New(ByVal other As FilterContext)
+        If other Is Nothing Then Return
+        PopupForm = other.PopupForm
+        FilterText = other.FilterText
+      End Sub
+
+      ''' <summary>
+      ''' Hides every item outside the group of the filter's first letter; those can never match.
+      ''' </summary>
+      Public Sub ApplyFilter2()
+        Dim group As List(Of Control) = Nothing
+        PopupForm.ControlByText.TryGetValue(FilterText.Substring(0, 1), group)
+        For Each c As Control In PopupForm.ControlList
+          If group Is Nothing OrElse Not group.Contains(c) Then
+            HideItem(PopupForm, c)
+          End If
+        Next
+      End Sub
+    End Class
+
+    ''' <summary>
+    ''' The pass over the items whose text starts with the filter's first letter.
+    ''' </summary>
+    Private NotInheritable Class FilterClosure
+      Public FilterContext As FilterContext
+      Public SearchText As String = ""
+
+      Public Sub New(ByVal other As FilterClosure)
+        If other Is Nothing Then Return
+        FilterContext = other.FilterContext
+        SearchText = other.SearchText
+      End Sub
+
+      ''' <summary>
+      ''' Within the letter's group, an item stays shown only when its text starts with the whole
+      ''' filter text, compared without case.
+      ''' </summary>
+      Public Sub ClosureHandler()
+        Dim group As List(Of Control) = Nothing
+        If Not FilterContext.PopupForm.ControlByText.TryGetValue(SearchText, group) Then Return
+        For Each c As Control In group
+          If c.Text.ToUpper().StartsWith(FilterContext.FilterText) Then
+            c.Visible = True
+          Else
+            HideItem(FilterContext.PopupForm, c)
+          End If
+        Next
+      End Sub
+    End Class
+
+    ''' <summary>
+    ''' Hides one item and records it, so clearing the filter shows it again. Both filter threads
+    ''' call this, so the list is locked.
+    ''' </summary>
+    Private Shared Sub HideItem(ByVal form As frmNewComboPopup, ByVal c As Control)
+      c.Visible = False
+      SyncLock form.HiddenControls
+        If Not form.HiddenControls.Contains(c) Then form.HiddenControls.Add(c)
+      End SyncLock
+    End Sub
+
+#End Region
+
   End Class
 
 

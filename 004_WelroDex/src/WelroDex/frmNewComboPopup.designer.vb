@@ -78,15 +78,15 @@ Partial Class frmNewComboPopup
         'nlTxtFilter
         '
         Me.nlTxtFilter.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.nlTxtFilter.EditMask = Nothing
+        Me.nlTxtFilter.EditMaskActual = Nothing
         Me.nlTxtFilter.Font = New System.Drawing.Font(CStr(LookupItemByIndex(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.nlTxtFilter.HintText = ""
         Me.nlTxtFilter.Location = New System.Drawing.Point(73, 6)
         Me.nlTxtFilter.Multiline = True
-        Me.nlTxtFilter.MultilineLook = False
+        Me.nlTxtFilter.MultilineNewLook = False
         Me.nlTxtFilter.Name = CStr(LookupItemByIndex(443148))
         Me.nlTxtFilter.ReadOnly = True
-        Me.nlTxtFilter.ReadOnlyLook = False
+        Me.nlTxtFilter.ReadOnlyNewLook = False
         Me.nlTxtFilter.Size = New System.Drawing.Size(158, 33)
         Me.nlTxtFilter.TabIndex = 1
         Me.nlTxtFilter.TabStop = False
@@ -181,7 +181,7 @@ Partial Class frmNewComboPopup
         Me.NewTitleBar1.TabIndex = 0
         Me.NewTitleBar1.Text = CStr(LookupItemByIndex(443332))
         Me.NewTitleBar1.TextStyle = WelroDex.NewTitleBar.TEXT_STYLE.LeftCorner
-        Me.NewTitleBar1.TitleBarVisible = True
+        Me.NewTitleBar1.TitleVisible = True
         '
         'pnldock
         '

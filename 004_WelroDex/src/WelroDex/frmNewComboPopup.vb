@@ -157,5 +157,17 @@ Partial Public Class frmNewComboPopup
     Friend Shared Function IsChecked(ByVal target As Object) As Boolean
         Return DirectCast(target, CheckBox).Checked
     End Function
+
+    Friend Function GetSearchTimer() As Timer
+        Return SearchTimer
+    End Function
+
+    Friend Shared Function GetDefaultCursor() As Cursor
+        Return Cursors.Default
+    End Function
+
+    Friend Shared Sub ClearControlList(ByVal list As Object)
+        DirectCast(list, List(Of Control)).Clear()
+    End Sub
 End Class
 End Namespace

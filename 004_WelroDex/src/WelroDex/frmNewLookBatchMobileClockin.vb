@@ -116,7 +116,7 @@ Partial Public Class frmNewLookBatchMobileClockin
         Dim EnableProcess As Boolean = Me.nlcmbProcess.SelectedItem = "All Emails"
         Dim ShowNotes As Boolean = False
 
-        ControlHelper.SetWaitCursor(Me)
+        ControlTools.ControlLayout.SetWaitCursor(Me)
         StaffSharedEmail.Clear()
 
         ' The cursor reset and the return below run whether or not this read succeeds; on failure
@@ -221,7 +221,7 @@ Partial Public Class frmNewLookBatchMobileClockin
             Me.nlfgrdStaff.Redraw = True
         End If
 
-        ControlHelper.ResetCursor(Me)
+        ControlTools.ControlLayout.ResetCursor(Me)
         Return staffs_Initalise
 
     End Function

@@ -264,5 +264,21 @@ Partial Public Class frmNewLookBulkImport_API
     Friend Shared Sub SetListViewRoundedBase(ByVal target As Object, ByVal value As NewListView.RoundedBaseOptions)
         DirectCast(target, NewListView).RoundedBase = value
     End Sub
+
+    Friend Shared Sub SetTitleBarButtonHoverBackground(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewTitleBar).ButtonHoverBackground = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarHighlightOnClick(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewTitleBar).HighlightOnClick = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarTextStyle(ByVal target As Object, ByVal value As NewTitleBar.TEXT_STYLE)
+        DirectCast(target, NewTitleBar).TextStyle = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarTitleVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewTitleBar).TitleVisible = value
+    End Sub
 End Class
 End Namespace

@@ -89,10 +89,10 @@ Partial Public Class frmNewLookClockListForRoster
     Private Sub SetRowSubItems(ByVal lvi As ListViewItem, ByVal entry As RosterListHolder.RosterEntry)
 
         '------------------------------------
-        If lvClockedIn.UseLast2CharsOfSubItemAsImageIndex Then
+        If nlvClockedIn.UseLast2CharsOfSubItemAsImageIndex Then
         End If
 
-        If lvClockedOut.UseLast2CharsOfSubItemAsImageIndex Then
+        If nlvClockedOut.UseLast2CharsOfSubItemAsImageIndex Then
         End If
 
         '------------------------------------
@@ -117,7 +117,7 @@ Partial Public Class frmNewLookClockListForRoster
     Protected Sub RefreshTime()
 
         Dim dNow = DateTime.Now
-        lblTime.Text = dNow.ToString(CStr(GetObjectById(631830))) & CStr(GetObjectById(16830)) & Format(dNow, CStr(GetObjectById(222032))).ToUpper()
+        nlbTime.Text = dNow.ToString(CStr(GetObjectById(631830))) & CStr(GetObjectById(16830)) & Format(dNow, CStr(GetObjectById(222032))).ToUpper()
 
     End Sub
     '=========================================================================================
@@ -171,7 +171,7 @@ Partial Public Class frmNewLookClockListForRoster
 
         StopCapturing(False)
 
-        If _comodFiles.Access.IsLoggedInAsSystemEngineer Then
+        If _comodFiles.Access.LoggedInAsSystemEngineer Then
             If _comodMain.BridaToAPIv2_0 IsNot Nothing Then
                 ' Errors from the debug window are ignored so the access check still goes ahead.
                 Try
@@ -290,7 +290,7 @@ Partial Public Class frmNewLookClockListForRoster
             Me.Invalidate()
 
             frmPrintOptions.chkPrintNames.Text = CStr(GetObjectById(632078))
-            frmPrintOptions.DeptsPanelVisible = True
+            frmPrintOptions.showDeptsPanel(True)
 
             frmPrintOptions.ShowDialog(Me)
 

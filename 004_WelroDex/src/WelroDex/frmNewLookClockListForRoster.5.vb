@@ -95,7 +95,7 @@ Partial Public Class frmNewLookClockListForRoster
                 bInDepartment = RosterComparison.HasCommonItems(StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, sEntry.Code), lstDepartments)
             End If
 
-            If IsEntryTerminated(sEntry) OrElse StaffRosterHelpers.IsStaffHiddenFromUser(Cloud.Session.modSession.Username, RosterHelpers.CurrentStaff(ct)) Then
+            If IsEntryTerminated(sEntry) OrElse StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, RosterHelpers.CurrentStaff(ct)) Then
                 bShow = False
             End If
 
@@ -147,16 +147,16 @@ Partial Public Class frmNewLookClockListForRoster
 
         ' With no primary entries, only the secondary list is shown and the upper panel collapses.
         If Me._staffLists.PrimaryEntries.Count = 0 Then
-            Me.AddStaffToListView(CType(GetClockedOutListView(Me), NewListView), Me._staffLists.SecondaryEntries)
+            Me.AddStaffToVisibleLists(CType(GetClockedOutListView(Me), NewListView), Me._staffLists.SecondaryEntries)
             Me.nlpMain.Padding = New Padding(0, 0, 0, 0)
             Me.SplitContainer1.Panel1Collapsed = True
         Else
-            Me.AddStaffToListView(Me.nlvClockedIn, Me._staffLists.PrimaryEntries)
+            Me.AddStaffToVisibleLists(Me.nlvClockedIn, Me._staffLists.PrimaryEntries)
             Me.nlpMain.Padding = New Padding(0, 10, 0, 0)
 
             ' The lower panel is shown only when there are secondary entries to fill it.
             If Me._staffLists.SecondaryEntries.Count <> 0 Then
-                Me.AddStaffToListView(CType(GetClockedOutListView(Me), NewListView), Me._staffLists.SecondaryEntries)
+                Me.AddStaffToVisibleLists(CType(GetClockedOutListView(Me), NewListView), Me._staffLists.SecondaryEntries)
                 Me.SplitContainer1.Panel1Collapsed = False
                 Me.SplitContainer1.Panel2Collapsed = False
             Else
@@ -226,7 +226,7 @@ Partial Public Class frmNewLookClockListForRoster
         For x As Integer = 0 To Depts.Items.Count - 1
             ' Restricted users get only the departments listed in Access.
             If IsDepartmentRestricted(Access) Then
-                If Not Access.Exists(Depts.Items(x).Name) Then
+                If Not Access.UserAssignedToDepartment(Depts.Items(x).Name) Then
                     Continue For
                 End If
                 NameList.Add(Depts.Items(x).Name)

@@ -40,6 +40,22 @@ Partial Public Class frmNewLookClockListForRoster
     End Class
 
     ''' <summary>
+    ''' Orders roster entries by the name shown in the lists, case-insensitively. The secondary
+    ''' list is ordered the same way.
+    ''' </summary>
+    Private NotInheritable Class EntryNameComparer
+        Public Shared ReadOnly [Default] As New EntryNameComparer
+
+        Public Function CompareEntriesByName(ByVal x As RosterListHolder.RosterEntry, ByVal y As RosterListHolder.RosterEntry) As Integer
+            Return String.Compare(x.DisplayName, y.DisplayName, StringComparison.CurrentCultureIgnoreCase)
+        End Function
+
+        Public Function CompareEntriesByNameAlt(ByVal x As RosterListHolder.RosterEntry, ByVal y As RosterListHolder.RosterEntry) As Integer
+            Return CompareEntriesByName(x, y)
+        End Function
+    End Class
+
+    ''' <summary>
     ''' Each option has a fixed explicit value.
     ''' </summary>
     Public Enum AccessProtectedOptions

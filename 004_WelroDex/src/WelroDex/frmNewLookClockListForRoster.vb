@@ -71,5 +71,25 @@ Partial Public Class frmNewLookClockListForRoster
     Friend Shared Function GetZoomButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookClockListForRoster).nlBtnZoom
     End Function
+
+    Friend Shared Function GetRebrandBackColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+    End Function
+
+    Friend Shared Function GetRebrandForeColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+    End Function
+
+    Friend Shared Function GetRebrandMagentaColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_MAGENTA
+    End Function
+
+    Friend Shared Function GetEntryCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
 End Class
 End Namespace

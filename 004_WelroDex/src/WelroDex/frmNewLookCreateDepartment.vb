@@ -18,7 +18,7 @@ Public Class frmNewLookCreateDepartment
         ControlHelpers.ReplaceControl(txtName, ntbName)
         ControlHelpers.ReplaceControl(lblTitle, nlbTitle)
         ControlHelpers.ReplaceControl(cboXeroTrack, ncoMYOBJob)
-        ControlHelpers.ReplaceControl(MyobJobTextBox, ntbMYOBJob)
+        ControlHelpers.ReplaceControl(txtMYOBJob, ntbMYOBJob)
         ControlHelpers.ReplaceControl(lblParallelTitle, nlbTitleParallel)
         ControlHelpers.ReplaceControl(cboXeroTrackParallel, ncoParallelMYOBJob)
         ControlHelpers.ReplaceControl(txtMYOBJobParallel, ntbParallelMYOBJob)

@@ -22,7 +22,7 @@ Partial Public Class frmNewLookEmailSend
         ' orientation.
         nlSplitterMain.SplitterDistance = 300
 
-        SystemRoutines.FormSetup(Me)
+        Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
         ' Painting through an off-screen buffer cuts flicker when the form and its grid redraw.
         DoubleBuffered = True
     End Sub

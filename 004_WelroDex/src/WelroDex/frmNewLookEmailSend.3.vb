@@ -20,16 +20,16 @@ Partial Public Class frmNewLookEmailSend
 
         ' Held True while the items are added and checked, then reset to False.
         _hasChanges = True
-        cboPayGroups.Items.Clear()
+        cboPayGroupfilter.Items.Clear()
 
         For i = 0 To _comodFiles.Groups.Current.Groups.Count - 1
-            cboPayGroups.Items.Add(_comodFiles.Groups.Current.Groups(i).Name)
+            cboPayGroupfilter.Items.Add(_comodFiles.Groups.Current.Groups(i).Name)
         Next
 
         Dim j As Integer
-        For j = 0 To cboPayGroups.Items.Count - 1
+        For j = 0 To cboPayGroupfilter.Items.Count - 1
             ' Every pay group starts checked.
-            cboPayGroups.SetChecked(j, True)
+            cboPayGroupfilter.SetItemChecked(j, True)
         Next
 
         _hasChanges = False
@@ -41,7 +41,7 @@ Partial Public Class frmNewLookEmailSend
         If Not _comodFiles.Depts.Use Then
             cboDepartments.Visible = False
             lbldept.Visible = False
-            pnlDepartments.Visible = False
+            nlpbldepts.Visible = False
             Return
         End If
 
@@ -53,7 +53,7 @@ Partial Public Class frmNewLookEmailSend
             Return
         End If
 
-        Dim user As Integer = _comodFiles.Access.IndexOfUser(_comodFiles.ActiveUser)
+        Dim user As Integer = _comodFiles.Access.IndexOfUser(_comodFiles.Access.UserName)
 
         cboDepartments.Items.Clear()
 
@@ -106,7 +106,7 @@ Partial Public Class frmNewLookEmailSend
     Public Sub ShowAdvanced()
         pnlPayGroupfilter.Visible = chkShowAdvancedPublishing.Checked
         pnlAdvanced.Visible = chkShowAdvancedPublishing.Checked
-        chkSelectAll.Visible = chkShowAdvancedPublishing.Checked
+        nlchkSelAllorNone.Visible = chkShowAdvancedPublishing.Checked
 
         If chkShowAdvancedPublishing.Checked Then
             chkBCC.Visible = True
@@ -119,11 +119,11 @@ Partial Public Class frmNewLookEmailSend
         End If
 
         chkWeekByWeek.Visible = chkShowAdvancedPublishing.Checked AndAlso _comodFiles.GarviDex.FortnightlyRoster
-        pnlFortnightly.Visible = chkShowAdvancedPublishing.Checked AndAlso _comodFiles.GarviDex.FortnightlyRoster
+        pnlFort.Visible = chkShowAdvancedPublishing.Checked AndAlso _comodFiles.GarviDex.FortnightlyRoster
         ' Reloading clears the department list, so every department comes back checked each time
         ' the advanced option is toggled.
         loadNewCboDepts()
-        pnlDepartments.Visible = _comodFiles.Depts.Use
+        nlpbldepts.Visible = _comodFiles.Depts.Use
         grdMain.Cols("").Visible = chkShowAdvancedPublishing.Checked
 
         ' Week-by-week is cleared once hidden, before the roster handler below reads it.

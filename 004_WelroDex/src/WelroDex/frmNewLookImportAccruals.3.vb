@@ -82,7 +82,7 @@ Partial Public Class frmNewLookImportAccruals
         bHasMapping = False
         oMapping = Nothing
         ' A Nothing result means there is no custom mapping for this format and batch.
-        oMapping = Helpers.ImportHelpers.GetFileMapping(ePayrollFormat, sBatch)
+        oMapping = Helpers.ImportHelpers.LookupAccrualMapping(ePayrollFormat, sBatch)
         bHasMapping = oMapping IsNot Nothing
 
         lstFormats = New List(Of KeyValuePair(Of String, enmPayrollFormat))
@@ -393,5 +393,9 @@ Partial Public Class frmNewLookImportAccruals
     Friend Shared Sub SetValueMember(ByVal target As Object, ByVal value As Object)
         DirectCast(target, ListControl).ValueMember = DirectCast(value, String)
     End Sub
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
 End Class
 End Namespace

@@ -16,6 +16,25 @@ Partial Public Class frmNewLookImportAccruals
     Private _formLoaded As Boolean
     Private Shared _defaultInstance As frmNewLookImportAccruals
 
+    ''' <summary>
+    ''' The import for all sites, or the multi-site import: the base form takes the settings and
+    ''' builds its controls, and the new-look ones are swapped in for the payroll format.
+    ''' </summary>
+    Public Sub New(ByVal RunningParallel As Boolean, ByVal MultiSiteImport As Boolean, ByVal GarvidexSettings As clGarviDexSettings, ByVal Mappings As clGlobalSettings, ByVal myParent As Form)
+        MyBase.New(RunningParallel, MultiSiteImport, GarvidexSettings, Mappings, myParent)
+        InitializeComponent()
+        ApplyPayrollFormat(GarvidexSettings.PayrollFormat)
+    End Sub
+
+    ''' <summary>
+    ''' The import of one site's accruals, in the new look.
+    ''' </summary>
+    Public Sub New(ByVal SiteIndex As Integer, ByVal SiteName As String, ByVal RunningParallel As Boolean, ByVal GarvidexSettings As clGarviDexSettings, ByVal Mappings As clGlobalSettings)
+        MyBase.New(RunningParallel, GarvidexSettings, Mappings, SiteIndex, SiteName)
+        InitializeComponent()
+        ApplyPayrollFormat(GarvidexSettings.PayrollFormat)
+    End Sub
+
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try

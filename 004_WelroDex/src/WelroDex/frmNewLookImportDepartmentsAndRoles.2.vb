@@ -113,7 +113,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
         End Try
 
         If ShouldPromptForCredentials() Then
-            If CType(GetQbxmlMsgsRs(qbclass), clDB_Reckon_Hosted.QbXmlMessagesResponse).ClassQueryRs IsNot Nothing Then
+            If CType(GetQbxmlMsgsRs(qbclass), clDB_Reckon_Hosted.QBXMLMsgsRs).ClassQueryRs IsNot Nothing Then
                 ' With no ClassRet entries this gives -1, and the loop does not run.
                 iCount = CType(GetClassQueryRs(GetQbxmlMsgsRs(qbclass)), clDB_Reckon_Hosted.ClassQueryRs).ClassRet.Count - 1
 

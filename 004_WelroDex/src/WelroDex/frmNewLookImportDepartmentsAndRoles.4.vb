@@ -116,9 +116,9 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                                                     Else
                                                         Dim siteRowNum As Integer = _comodFiles.SiteSettings.Allowances.IndexOf(shortName)
                                                         If OverwriteExisting Then
-                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfParallelMYOBJob(fullName)
+                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfParallelJob(fullName)
                                                         Else
-                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(fullName)
+                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfJob(fullName)
                                                         End If
                                                         If siteRowNum = -1 Then
                                                             uctGridImport.usrRows.Add(fullName, True, shortName, fullName)
@@ -137,11 +137,11 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                                                         End If
                                                     Else
                                                         Dim siteRowNum As Integer = _comodFiles.SiteSettings.Allowances.IndexOf(shortName)
-                                                        If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(fullName)
+                                                        If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfJob(fullName)
                                                         If OverwriteExisting Then
-                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfParallelMYOBJob(fullName)
+                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfParallelJob(fullName)
                                                         Else
-                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(fullName)
+                                                            If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfJob(fullName)
                                                         End If
                                                         If siteRowNum = -1 Then
                                                             uctGridImport.usrRows.Add(fullName, True, shortName, fullName)
@@ -185,9 +185,9 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                                                 Else
                                                     Dim siteRowNum As Integer = _comodFiles.SiteSettings.Allowances.IndexOf(strDepartmentName)
                                                     If OverwriteExisting Then
-                                                        If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfParallelMYOBJob(strClassName)
+                                                        If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfParallelJob(strClassName)
                                                     Else
-                                                        If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(strClassName)
+                                                        If siteRowNum = -1 Then siteRowNum = _comodFiles.SiteSettings.Allowances.IndexOfJob(strClassName)
                                                     End If
                                                     If siteRowNum = -1 Then
                                                         uctGridImport.usrRows.Add(strClassName, True, strDepartmentName, strClassName)

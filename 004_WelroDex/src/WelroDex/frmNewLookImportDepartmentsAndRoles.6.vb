@@ -331,5 +331,22 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
     Friend Shared Function GetStringLength(ByVal target As Object) As Integer
         Return DirectCast(target, String).Length
     End Function
+
+    Friend Shared Function GetGridRows(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid).rows
+    End Function
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function FindDepartmentIndex(ByVal departments As Object, ByVal name As Object) As Integer
+        Return DirectCast(departments, Global.WelroDex.clGarviDexSettings.clDepartments).IndexOf(CStr(name))
+    End Function
+
+    Friend Shared Function GetPayrollPassword(ByVal settings As Object) As Object
+        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).Password
+    End Function
 End Class
 End Namespace

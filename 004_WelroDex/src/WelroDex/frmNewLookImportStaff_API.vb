@@ -464,5 +464,25 @@ Partial Class frmNewLookImportStaff_API
     Friend Shared Sub SetWizardThreePanel(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmNewLookImportStaff_API).WizardThreePanel = DirectCast(value, Panel)
     End Sub
+
+    Friend Shared Sub SetTitleBarButtonHoverBackground(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewTitleBar).ButtonHoverBackground = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarHighlightOnClick(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewTitleBar).HighlightOnClick = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarTextStyle(ByVal target As Object, ByVal value As NewTitleBar.TEXT_STYLE)
+        DirectCast(target, NewTitleBar).TextStyle = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarTitleVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewTitleBar).TitleVisible = value
+    End Sub
+
+    Friend Shared Function GetBlueColor2() As Color
+        Return Color.Blue
+    End Function
 End Class
 End Namespace

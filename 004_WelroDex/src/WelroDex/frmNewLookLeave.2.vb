@@ -28,7 +28,7 @@ Partial Public Class frmNewLookLeave
         ControlHelpers.ReplaceControl(butApprove, nbtApprove)
         ControlHelpers.ReplaceControl(butDecline, nbtDecline)
         ControlHelpers.ReplaceControl(btnSetToPending, nbtSetToPending)
-        ControlHelpers.ReplaceControl(_calMain, calAvailabilityDaysOuter)
+        ControlHelpers.ReplaceControl(_calMain, nlcMain)
 
         With _calMain
             ControlHelpers.ReplaceControl(.lblYear, nllblYear)
@@ -47,8 +47,8 @@ Partial Public Class frmNewLookLeave
         GridStyler.ApplyGridStyle(Me, grdStaffOnLeave, New Font(StringTable.StringTable.GetMessageText(35834), 8.25F, FontStyle.Regular), 12.0F)
         ' The source grid is styled before its settings are copied, and the copy is styled again
         ' with the same font and size.
-        ControlHelpers.CopyFlexGridSettings(grdStaffOnLeave, nGdGridList, True)
-        GridStyler.ApplyGridStyle(Me, nGdGridList, New Font(StringTable.StringTable.GetMessageText(35834), 8.25F, FontStyle.Regular), 12.0F)
+        ControlHelpers.CopyFlexGridSettings(grdStaffOnLeave, nlgrdStaffOnLeave, True)
+        GridStyler.ApplyGridStyle(Me, nlgrdStaffOnLeave, New Font(StringTable.StringTable.GetMessageText(35834), 8.25F, FontStyle.Regular), 12.0F)
 
         '================================================'
 
@@ -60,7 +60,7 @@ Partial Public Class frmNewLookLeave
         ControlHelpers.ReplaceControl(ChkSelectAllRequests, nlChkSelectAllRequests)
         ControlHelpers.ReplaceControl(chkShowAll, nlChkShowOld)
         ControlHelpers.ReplaceControl(chkExcludeUnAvailability, nlChkExcludeUnAvailability)
-        ControlHelpers.ReplaceControl(chkExcludeLeaveBooking, nlChkExcludeLeaveBooking)
+        ControlHelpers.ReplaceControl(chkExcludeLeaveBooking, nchkExcludeLeaveBooking)
 
         '================================================'
 
@@ -104,11 +104,11 @@ Partial Public Class frmNewLookLeave
         LoadCalendar()
     End Sub
     Private Sub NWBtnShowNext_Leave58(ByVal sender As Object, ByVal e As System.EventArgs)
-        Me.calAvailabilityDaysOuter.Process_Increase_Small()
+        Me.nlcMain.Process_Increase_Small()
         LoadCalendar()
     End Sub
     Private Sub NWBtnShowNext_Leave59(ByVal sender As Object, ByVal e As System.EventArgs)
-        Me.calAvailabilityDaysOuter.Process_Decrease_Small()
+        Me.nlcMain.Process_Decrease_Small()
         LoadCalendar()
     End Sub
     Private Sub NWBtnShowNext_Leave60(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -133,12 +133,12 @@ Partial Public Class frmNewLookLeave
         Me.nlpStaffList.Dock = DockStyle.None
         Me.nlpStaffList.Parent = Nothing
         Me.nlpStaffList.Visible = (nssMain(False) = StringTable.StringTable.GetMessageText(583640))
-        Me.nlpStaffList.Parent = Me.nlpWrapper
+        Me.nlpStaffList.Parent = Me.pnlWrapper
         Me.nlpStaffList.Dock = DockStyle.Fill
         Me.nlpStaffList.BringToFront()
 
         Me.nlbtnExport.Visible = Me.nlpCalendar.Visible
-        Me.nllblPubHolKey.Visible = Me.nlpCalendar.Visible
+        Me.nlblPubHolKey.Visible = Me.nlpCalendar.Visible
 
         ' History and staff-on-leave data reload, with filters reapplied, each time their view is
         ' selected.

@@ -16,6 +16,21 @@ Public Class frmNewLookLinkStaffPayLevels
     Private gHaveLoadedSites As Boolean
     Private gStaffTab As DataTable
 
+    ''' <summary>
+    ''' Links staff of the batch's sites and of the pay group (every pay group for "") to the pay
+    ''' level given; the sites are loaded when the form loads.
+    ''' </summary>
+    Public Sub New(ByVal Batch As String, ByVal PayGroup As String, ByVal Level As Object)
+        InitializeComponent()
+        gEndDate = Batch
+        gStartDate = PayGroup
+        gLevel = CType(Level, clLevel)
+        gStaffDictionary = New SortedList(Of String, StaffList)
+        gStaffDictionaryTerms = New SortedList(Of String, StaffList)
+        gSitesDictionary = New SortedList(Of String, String)
+        AddHandler Me.Load, AddressOf frmNewLookLinkStaffPayLevels_Load
+    End Sub
+
 #Region "New Stuff"
 
     Private Sub frmNewLookLinkStaffPayLevels_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)

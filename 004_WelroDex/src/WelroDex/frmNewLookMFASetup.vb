@@ -74,7 +74,9 @@ Public Class frmNewLookMFASetup
             End If
         End Try
 
-        Dim qrGenerator As New QRCoder.QRCode("Generating secret...", sSecret, "Generating secret...")
+        ' The code holds an otpauth:// key URI (QRCoder's one-time-password payload) for the secret.
+        Dim otpPayload As New Global.QRCoder.PayloadGenerator.OneTimePassword() With {.Label = "Generating secret...", .Secret = sSecret, .Issuer = "Generating secret..."}
+        Dim qrGenerator As New Global.QRCoder.QRCode(New Global.QRCoder.QRCodeGenerator().CreateQrCode(otpPayload.ToString(), Global.QRCoder.QRCodeGenerator.ECCLevel.Q))
 
         picQR.Image = qrGenerator.GetGraphic(20, Color.Black, Color.White, AppResources.ImageResources.Icon48x48, 25, 6, True)
 

@@ -38,7 +38,7 @@ Partial Public Class frmNewLookMain
     Public Sub SetSelected(ByRef SelectedButton As NewLineButton)
         ' Clearing comes before marking the chosen button, so at most one line button in the panel
         ' stays selected. Other controls are skipped.
-        For Each b As Object In pnlSelectedItem.Controls
+        For Each b As Object In Me.Controls
             If TypeOf b Is NewLineButton Then
                 CType(b, NewLineButton).Selected = False
             End If

@@ -158,11 +158,11 @@ Partial Public Class frmNewLookMain
                             ApplyStringSetting(_printSettings, itm.Code)
                         End Using
                     ElseIf cboOptions.Items(selectedIndex) = StringTable.StringTable.GetMessageText(880714) Then
-                        reload = (_departmentMode <> DeptMode.ByDepartment)
-                        _departmentMode = DeptMode.ByDepartment
+                        reload = (_departmentMode <> DeptMode.Payroll)
+                        _departmentMode = DeptMode.Payroll
                     ElseIf cboOptions.Items(selectedIndex) = StringTable.StringTable.GetMessageText(880728) Then
-                        reload = (_departmentMode <> DeptMode.BySite)
-                        _departmentMode = DeptMode.BySite
+                        reload = (_departmentMode <> DeptMode.NonPayroll)
+                        _departmentMode = DeptMode.NonPayroll
                     End If
                 End If
         End Select

@@ -113,7 +113,7 @@ Partial Public Class frmNewLookMain
 
         _alerts = modAlert.Alert(True, Nothing, modEnums.enumRosterType.NORMAL_ROSTER, Nothing, Nothing, Nothing)
 
-        Me.nicAlertsNotificationCount.Count = _alerts.Count
+        Me.nnoNotify.Count = _alerts.Count
 
     End Sub
 

@@ -127,7 +127,7 @@ Partial Public Class frmNewLookMain
    End Sub
 
    Private Sub ReloadRosterData(copyShifts As Boolean, copyLeave As Boolean, copyBreaks As Boolean, copyNotes As Boolean, useWorkingRoster As Boolean)
-      Dim dlg As New Models.RosterCopyForm(_comodMain.GetRosterFileDates(Me, RosterHelpers.RosterDate, RosterHelpers.IsLocked, False, False, False, modSession.enumStatus.Any, True, False, Nothing),
+      Dim dlg As New Models.RosterCopyForm(_comodMain.GetRosterFileDates(Me, RosterHelpers.RosterDate, RosterHelpers.IsLocked, False, False, False, modSession.enumStatus.ALL, True, False, Nothing),
                                           RosterHelpers.GetTemplateNames(Me, True), False,
                                           copyShifts, copyLeave, copyBreaks, copyNotes, useWorkingRoster)
       ShowDialogWithOwner(dlg, Me)

@@ -81,7 +81,7 @@ Partial Public Class frmNewLookMain
             RefreshView(ctlEditor)
             ' A failed template load reloads the main view and returns. Undo history, the API send
             ' and the visible roster view are left as they were.
-            If Not ctlEditor.LoadTemplateRoster(frmDates.TemplateName, frmDates._resetNames, frmDates.PreviousRosterDate, frmDates.CopyNames, frmDates._templateRadioSelected, frmDates.CopyFromRosterName) Then
+            If Not ctlEditor.LoadTemplateRoster(frmDates.TemplateName, frmDates._resetNames, frmDates.PreviousRosterDate, frmDates.CopyNames, frmDates._templateRadioSelected, frmDates.SelectedProfile) Then
                 LoadMainView(Date.MinValue, Date.MinValue)
                 Exit Sub
             End If

@@ -89,8 +89,8 @@ Partial Public Class frmNewLookMain
                 blnFileFound = False
                 ' Debugger.IsAttached is tested first, so this path is only built under a
                 ' debugger.
-                blnFileFound = Debugger.IsAttached AndAlso My.Computer.FileSystem.FileExists(Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, "Microsoft") - 28) & CStr(GetResourceByIndex(256132)))
-                blnFileFound = blnFileFound OrElse My.Computer.FileSystem.FileExists(Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, "Microsoft") - 1) & CStr(GetResourceByIndex(256280)))
+                blnFileFound = Debugger.IsAttached AndAlso My.Computer.FileSystem.FileExists(Strings.Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, "Microsoft") - 28) & CStr(GetResourceByIndex(256132)))
+                blnFileFound = blnFileFound OrElse My.Computer.FileSystem.FileExists(Strings.Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, "Microsoft") - 1) & CStr(GetResourceByIndex(256280)))
 
                 If blnFileFound OrElse (GarviDex.CentralisedPayrollBureau AndAlso GarviDex.ThisLocationIsPayrollBureau) Then
                     mnuFav.MenuItems.Add(CStr(GetResourceByIndex(882472)))
@@ -171,7 +171,7 @@ Partial Public Class frmNewLookMain
                 ' Any failure while building or checking the path is swallowed, which leaves
                 ' blnShow False and the entry hidden.
                 Try
-                    exePath = Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, "Microsoft") - 28)
+                    exePath = Strings.Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, "Microsoft") - 28)
 
                     ' Under a debugger, the path is rebuilt from the project folder above \bin
                     ' instead.

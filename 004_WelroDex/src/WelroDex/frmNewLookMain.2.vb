@@ -51,7 +51,7 @@ Partial Public Class frmNewLookMain
         Me.nfIconMesageCentre.CountLocationPercentage = New System.Drawing.Point(65, 35)
         Me.nfIconMesageCentre.CountSizePercentage = 45
         Me.nfIconMesageCentre.ForeColor = System.Drawing.Color.White
-        Me.nfIconMesageCentre.Image = Global.AppResources.ImageResources.Alert_02_322x672
+        Me.nfIconMesageCentre.Image = Global.AppResources.ImageResources.Mail_Black
         Me.nfIconMesageCentre.ImagePadding = New System.Windows.Forms.Padding(0, 2, 0, 0)
         Me.nfIconMesageCentre.Location = New System.Drawing.Point(878, 3)
         Me.nfIconMesageCentre.Name = "nfIconMesageCentre"
@@ -108,7 +108,7 @@ Partial Public Class frmNewLookMain
         Me.nnoNotifyAssistance.CountLocationPercentage = New System.Drawing.Point(65, 35)
         Me.nnoNotifyAssistance.CountSizePercentage = 45
         Me.nnoNotifyAssistance.ForeColor = System.Drawing.Color.White
-        Me.nnoNotifyAssistance.Image = Global.AppResources.ImageResources.Help_64x64
+        Me.nnoNotifyAssistance.Image = Global.AppResources.ImageResources.Question_Mark_Black
         Me.nnoNotifyAssistance.ImagePadding = New System.Windows.Forms.Padding(0, 5, 5, 0)
         Me.nnoNotifyAssistance.Location = New System.Drawing.Point(1031, 3)
         Me.nnoNotifyAssistance.Name = "nnoNotifyAssistance"
@@ -125,7 +125,7 @@ Partial Public Class frmNewLookMain
         Me.nnoOptions.CountLocationPercentage = New System.Drawing.Point(35, 35)
         Me.nnoOptions.CountSizePercentage = 45
         Me.nnoOptions.ForeColor = System.Drawing.Color.White
-        Me.nnoOptions.Image = Global.AppResources.ImageResources.Cog
+        Me.nnoOptions.Image = Global.AppResources.ImageResources.Cog_Black
         Me.nnoOptions.ImagePadding = New System.Windows.Forms.Padding(5, 5, 0, 0)
         Me.nnoOptions.Location = New System.Drawing.Point(990, 3)
         Me.nnoOptions.Name = "nnoOptions"
@@ -142,7 +142,7 @@ Partial Public Class frmNewLookMain
         Me.nnoCalendar.CountLocationPercentage = New System.Drawing.Point(65, 35)
         Me.nnoCalendar.CountSizePercentage = 45
         Me.nnoCalendar.ForeColor = System.Drawing.Color.White
-        Me.nnoCalendar.Image = Global.AppResources.ImageResources.Calendar
+        Me.nnoCalendar.Image = Global.AppResources.ImageResources.Calendar_Black
         Me.nnoCalendar.ImagePadding = New System.Windows.Forms.Padding(0, 5, 5, 0)
         Me.nnoCalendar.Location = New System.Drawing.Point(918, 3)
         Me.nnoCalendar.Name = "nnoCalendar"

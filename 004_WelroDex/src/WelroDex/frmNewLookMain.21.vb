@@ -91,7 +91,7 @@ Partial Public Class frmNewLookMain
                 ' Only the MYOB part of the chosen settings is passed to this form.
                 Dim frmstaffImport_API As New frmNewLookImportStaff_API(parallelsMode, x, bulkImportSettings.MYOB)
                 ' The form is shown only if it is not already disposed after construction.
-                If Not frmstaffImport_API.IsDisposed Then ShowFormDialog(frmstaffImport_API)
+                If Not frmstaffImport_API.IsDisposed Then ShowFormDialog(frmstaffImport_API, Me)
 
             Case CStr(GetResourceByIndex(882220))
 
@@ -101,7 +101,7 @@ Partial Public Class frmNewLookMain
                    _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
 
                     Dim expImpForm As New frmBulkImport_API()
-                    If Not expImpForm.IsDisposed Then ShowFormDialog(expImpForm)
+                    If Not expImpForm.IsDisposed Then ShowFormDialog(expImpForm, Me)
 
                 Else
 
@@ -123,7 +123,7 @@ Partial Public Class frmNewLookMain
                     End If
 
                     Dim frmstaffImport_API As New frmImportMeridianStaff_API(parallelsMode, x, importGl)
-                    If Not frmstaffImport_API.IsDisposed Then ShowFormDialog(frmstaffImport_API)
+                    If Not frmstaffImport_API.IsDisposed Then ShowFormDialog(frmstaffImport_API, Me)
 
                 End If
 

@@ -39,8 +39,8 @@ Partial Public Class frmNewLookMain
         Dim RowIndex As Integer
         Dim SiteName As String
         Dim IsParallelPayroll As Boolean
-        Dim LSS As Cloud.Settings.clGarviDexSettings
-        Dim GS As Cloud.Settings.clGlobalSettings
+        Dim LSS As clGarviDexSettings
+        Dim GS As clGlobalSettings
         Dim ParallelResult As System.Windows.Forms.DialogResult
         Dim q As frmNewLookImportAccruals
         Dim LocalOnly As Boolean
@@ -62,11 +62,11 @@ Partial Public Class frmNewLookMain
         IsParallelPayroll = False
 
         'LSS will hold all of the site settings needed for the import
-        LSS = Clone(Of Cloud.Settings.clGarviDexSettings)(GarviDex)
+        LSS = Clone(Of clGarviDexSettings)(GarviDex)
         'Read in the global settings
         Call Global.WelroDex.ReadGlobalSettings(Me, False, True, True, False)
         'and GS will hold the Global Settings
-        GS = Clone(Of Cloud.Settings.clGlobalSettings)(GlobalSettings)
+        GS = Clone(Of clGlobalSettings)(GlobalSettings)
 
         If GarviDex.RunningParallelPayrolls Then
             Dim ParallelChooser As New frmNewLookParallelPayrollChooser
@@ -80,7 +80,7 @@ Partial Public Class frmNewLookMain
         If IsParallelPayroll Then
             LSS.PayrollFormat = LSS.ParallelPayrollFormat
             ' Built from GlobalSettings, so this replaces the clone taken above.
-            GS = CType(ToParallelSettings(GlobalSettings), Cloud.Settings.clGlobalSettings)
+            GS = CType(ToParallelSettings(GlobalSettings), clGlobalSettings)
         End If
 
         ' Bureaus and firms with more than two sites pick a site. Otherwise the first site is

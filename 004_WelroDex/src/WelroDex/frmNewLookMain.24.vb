@@ -266,7 +266,7 @@ Partial Public Class frmNewLookMain
             ReadLocOpts(Me, "", "")
 
             With LocOpts.Roster
-                .AAAMode = cbAAAMode.Checked
+                .AAAMode = nckAAAMode.Checked
             End With
 
             WriteLocOpts(Me)

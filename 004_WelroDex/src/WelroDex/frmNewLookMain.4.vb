@@ -15,7 +15,7 @@ Partial Public Class frmNewLookMain
     Private _sites As New List(Of frmSelectSite.clSite)
     Private _initialLoadState As Integer = 1
     Private BudgetControl As New uctNewLookBudget
-    Private _chartModel As New JSfZsksshbgg9dprepx.ChartModel
+    Private _chartModel As New JSfZsksshbgg9dprepx.uctPaysNewLook
     Private SalesControl As New uctNewLookSales
     Private _viewMode As ViewMode = ViewMode.Rosters
     Private _alertLoadState As AlertLoadState = AlertLoadState.NotLoaded
@@ -159,7 +159,7 @@ Partial Public Class frmNewLookMain
         End If
 
         If Not _printSettings Is Nothing Then
-            _printSettings.UpdateBrandTheme()
+            _printSettings.ApplyRebrandColours()
         End If
 
         If Not (ReportsForm Is Nothing) Then
@@ -177,7 +177,7 @@ Partial Public Class frmNewLookMain
         End If
 
         If Not _chartModel Is Nothing Then
-            _chartModel.UpdateBrandTheme()
+            _chartModel.ApplyBrandTheme()
         End If
 
         If Not SalesControl Is Nothing Then

@@ -54,7 +54,7 @@ Partial Public Class frmNewLookMain
             ' an empty name skips the file work below.
             PrevServerNm = _comodFiles.GlobalSettings.POSInterfaceSettings.ServerName
 
-            If _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType = enumPOSInterfaceType.Ralderex Then
+            If _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType = modEnums.enmSalesType.RALDEREX Then
                 If _comodFiles.GarviDex.UsingRalderex = True Then
                     If _comodFiles.LocOpts.ProcessSalesOnThisPC = True Then
                         If PrevServerNm <> "" Then
@@ -121,7 +121,7 @@ Partial Public Class frmNewLookMain
 
             modSportal.LoadSiteInfo(modSession.Username, Nothing)
 
-            modSportal.Send_WageLochAudit(modSession.Username, CStr(ToText(GetUserName(_comodFiles.Access))), "", StringTable.GetMessageText(880350), StringTable.GetMessageText(779646), False)
+            modSportal.Send_BridaToAudit(modSession.Username, CStr(ToText(GetUserName(_comodFiles.Access))), "", StringTable.GetMessageText(880350), StringTable.GetMessageText(779646), False)
 
             ' Bureau mode needs both flags; either one alone gives the normal layout.
             Dim isBureau As Boolean = _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau

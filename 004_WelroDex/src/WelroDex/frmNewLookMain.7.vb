@@ -89,10 +89,10 @@ Partial Public Class frmNewLookMain
         ' Cost-centre settings are checked only when ShowSales is off. Both routes still need the
         ' sales percentage permission.
         If _comodFiles.SiteSettings.ShowSales = True Then
-            pwAllowed = _comodFiles.Access.HasPermission(enumUserPerm.SHOW_SALES_PERCENTAGE)
+            pwAllowed = _comodFiles.Access.Allowed(enumUserPerm.SHOW_SALES_PERCENTAGE)
         ElseIf _comodFiles.GarviDex.UseCostCentres = True Then
             If _comodFiles.GarviDex.ForceSalesByCostCentre = True Then
-                pwAllowed = _comodFiles.Access.HasPermission(enumUserPerm.SHOW_SALES_PERCENTAGE)
+                pwAllowed = _comodFiles.Access.Allowed(enumUserPerm.SHOW_SALES_PERCENTAGE)
             End If
         End If
 

@@ -131,10 +131,6 @@ Partial Public Class frmNewLookMain
         Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
     End Sub
 
-    Friend Shared Sub SetDock(ByVal control As Object, ByVal value As DockStyle)
-        Global.WelroDex.frmImportAccruals.SetDock(control, value)
-    End Sub
-
     Friend Shared Function ShowMessage(ByVal owner As IWin32Window, ByVal text As String, Optional ByVal Style As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal caption As Object = Nothing) As DialogResult
         Return Global.MessageDialogs.MessageBoxCompat.ShowMessage(owner, text, Style, caption)
     End Function
@@ -339,12 +335,120 @@ Partial Public Class frmNewLookMain
         DirectCast(target, Control).UseWaitCursor = value
     End Sub
 
-    Friend Shared Sub SetVisible(ByVal target As Object, ByVal value As Boolean)
-        DirectCast(target, Control).Visible = value
-    End Sub
-
     Friend Shared Function ContainsText(ByVal text As Object, ByVal search As Object) As Boolean
         Return Global.WelroDex.clsSiteFiles.ContainsText(text, search)
+    End Function
+
+    Friend Function GetRosterListForm() As frmNewLookRosterList
+        Return RosterListForm
+    End Function
+
+    Friend Function GetRosterView() As Object
+        Return RosterView
+    End Function
+
+    Friend Function GetRotationListForm() As frmNewLookRotationList
+        Return RotationListForm
+    End Function
+
+    Friend Function GetSettingsMenu() As NewContextMenu
+        Return _settingsMenu
+    End Function
+
+    Friend Function GetTemplateListForm() As frmNewLookTemplateList
+        Return TemplateListForm
+    End Function
+
+    Friend Function GetTimesheetListForm() As frmNewLookTimesheetList
+        Return TimesheetListForm
+    End Function
+
+    Friend Shared Function IsNewLookFormShown(ByVal target As Object) As Boolean
+        Return DirectCast(target, frmNewLookStaffNonPayroll_API).NewLookFormShown
+    End Function
+
+    Friend Shared Function IsSelected(ByVal target As Object) As Boolean
+        Return DirectCast(target, NewLineButton).Selected
+    End Function
+
+    Friend Shared Sub SetCount(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, NewNotifyIcon).Count = value
+    End Sub
+
+    Friend Shared Sub SetLineButtonForeColour(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewLineButton).ForeColor = value
+    End Sub
+
+    Friend Shared Sub SetLineButtonSelectedColour(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewLineButton).SelectedColor = value
+    End Sub
+
+    Friend Shared Sub SetLineButtonSelectedHoverColour(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewLineButton).SelectedHoverColor = value
+    End Sub
+
+    Friend Shared Sub SetNotifyForeColour(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewNotifyIcon).ForeColor = value
+    End Sub
+
+    Friend Shared Function GetRedColour() As Color
+        Return Color.Red
+    End Function
+
+    Friend Shared Function IsAdminUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function IsPermitted(ByVal access As Object, ByVal action As Global.WelroDex.enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, action)
+    End Function
+
+    Friend Shared Function AddItem(ByVal items As Object, ByVal item As Object) As Integer
+        Return DirectCast(items, ComboBox.ObjectCollection).Add(item)
+    End Function
+
+    Friend Shared Sub ClearControls(ByVal controls As Object)
+        DirectCast(controls, Control.ControlCollection).Clear()
+    End Sub
+
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Function GetEntryCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function GetItemCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Function GetLeaveTemplateListForm() As Object
+        Return mfrmNewLookLeaveTemplateList
+    End Function
+
+    Friend Function GetPayrollForm() As Object
+        Return mfrmNewLookPayroll_API
+    End Function
+
+    Friend Shared Function GetPayrollUserId(ByVal settings As Object) As Object
+        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).UserID
+    End Function
+
+    Friend Function GetTimesheetView() As Object
+        Return mfrmNewLookTimesheet
+    End Function
+
+    Friend Shared Sub SetComboItemChecked(ByVal combo As Object, ByVal index As Integer, ByVal checked As Boolean)
+        DirectCast(combo, Global.WelroDex.NewCombo).SetItemChecked(index, checked)
+    End Sub
+
+    Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
     End Function
 End Class
 End Namespace

@@ -201,7 +201,7 @@ Partial Public Class frmNewLookMessageCentre
 
         ' Single quotes in the user name and filter text are doubled before they are substituted
         ' into the query text. The tab decides which note type string is quoted in.
-        Dt = restModSportal.Get_SportalTable(CStr(ReplaceText(CStr(ReplaceText(GetMessageText(893140) & GetMessageText(896444) &
+        Dt = SportalRestAPI.restModSportal.Get_SportalTable(CStr(ReplaceText(CStr(ReplaceText(GetMessageText(893140) & GetMessageText(896444) &
                                                                                _sqlUtils.Squote(If(What = enTabs.Staff_Portal_Notifications, GetMessageText(560518), GetMessageText(892902))) &
                                                                                GetMessageText(896480),
                                                                                GetMessageText(896538),
@@ -248,7 +248,7 @@ Partial Public Class frmNewLookMessageCentre
         Dim Utils As New Utils
         Dim PortalUsers As New List(Of String)
         ' Single quotes in the site code are doubled before substitution.
-        Dim dt As DataTable = restModSportal.Get_SportalTable(GetMessageText(896646).Replace(GetMessageText(44198), Replace(Sitecode, "'", "''")))
+        Dim dt As DataTable = SportalRestAPI.restModSportal.Get_SportalTable(GetMessageText(896646).Replace(GetMessageText(44198), Replace(Sitecode, "'", "''")))
 
         If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
 

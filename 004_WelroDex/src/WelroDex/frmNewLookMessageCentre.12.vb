@@ -29,7 +29,7 @@ Partial Public Class frmNewLookMessageCentre
 
         Dim Appuserlist As New List(Of String)
 
-        Dim Appuser As DataTable = restModSportal.Get_SportalTable("SELECT *FROM Sportal_MDev_Users WHERE site_code = " &
+        Dim Appuser As DataTable = SportalRestAPI.restModSportal.Get_SportalTable("SELECT *FROM Sportal_MDev_Users WHERE site_code = " &
                                                       objutils.Squote(SiteCode) & " ORDER BY Firstname,Surname")
 
         If Not Appuser Is Nothing Then
@@ -63,7 +63,7 @@ Partial Public Class frmNewLookMessageCentre
             NewNote = Me.lvwNotes.Items(SportalNoteid).Tag
 
             Me.txtPortalNoteTitle.Text = NewNote.Item("Notes_Title")
-            Me.txtNotes.Text = _sqlUtils.ConvertHtmlToText(NewNote.Item("Notes_Body"))
+            Me.txtNotes.Text = _sqlUtils.HTMLToText(NewNote.Item("Notes_Body"))
             Me.dtClockNoteStart.Value = NewNote.Item("Notes_StartDate")
             Me.dtClockNoteEnd.Value = NewNote.Item("Notes_EndDate")
 

@@ -168,7 +168,7 @@ Partial Public Class frmNewLookMessageCentre
                 Visible = Visible Or (CType(GetViewSelector(Me), ClientControls.ButtonListPanel).SelectedIndex = 1 AndAlso Not String.IsNullOrEmpty(CStr(E.DBValue(.Item(X, "Mobile")))))
                 Visible = Visible Or CType(GetViewSelector(Me), ClientControls.ButtonListPanel).SelectedIndex = 2
                 If _comodFiles.Depts.Use Then
-                    Visible = Visible And Roster.Comparison.RosterComparison.HasCommonItems(Departments, RosterRules2.StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, Code))
+                    Visible = Visible And Global.RosterComparisons.RosterComparison.HasCommonItems(Departments, RosterRules2.StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, Code))
                 End If
                 .Rows(X).Visible = Visible
             Next

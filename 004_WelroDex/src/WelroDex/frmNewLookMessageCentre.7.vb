@@ -118,9 +118,9 @@ Partial Public Class frmNewLookMessageCentre
     Public Sub SendSMSClickSend()
         Dim totSMS As Integer
         Dim smsCount As Double
-        Dim smsList As List(Of SMSMessage)
+        Dim smsList As List(Of ClickSend.SMSMessage)
         Dim smsb As String
-        smsList = New List(Of SMSMessage)
+        smsList = New List(Of ClickSend.SMSMessage)
 
         totSMS = GridRowUtilities.GridRowHelper.FindRowsWithColumnFlag(nlGrdStaff, StringTable.StringTable.GetMessageText(320574), True).Count
         smsb = _sqlUtils.ReduceTxtForSMS(MessageBodyTextBox.Text.Trim)
@@ -134,7 +134,7 @@ Partial Public Class frmNewLookMessageCentre
         ' of recipients match.
         For Each staffRow As Row In GridRowUtilities.GridRowHelper.FindRowsWithColumnFlag(nlGrdStaff, StringTable.StringTable.GetMessageText(320574), True)
             Dim mobile As String = CStr(staffRow(StringTable.StringTable.GetMessageText(277082)))
-            Dim msg As New SMSMessage(mobile, smsb)
+            Dim msg As New ClickSend.SMSMessage(mobile, smsb)
             smsList.Add(msg)
         Next
 
@@ -145,7 +145,7 @@ Partial Public Class frmNewLookMessageCentre
         End If
 
         Dim clickSendClient As ClickSend = New ClickSend(Cloud.Session.modSession.Username, _comodFiles.GarviDex.SMS.APIKey)
-        Dim retCodes As List(Of SMSResult)
+        Dim retCodes As List(Of ClickSend.SMSResult)
         Dim retMsg As String
         Dim ret As Boolean
         Dim replyOption As enmSMSReplyOption

@@ -139,15 +139,15 @@ Partial Public Class frmNewLookMessageCentre
 
         If nlchkSendTomobiles.Visible AndAlso nlchkSendTomobiles.Checked Then
             recipients = New List(Of String)
-            id = PushNotificationSender.RecipientScope.Department
+            id = PushNotificationSender.RecipientScope.Groups
             ' section must parse as a number, or CDbl throws after the SQL has already run. Any
             ' value other than 0 or 1 leaves an empty recipient list.
             If CDbl(section) = 0 Then
-                id = PushNotificationSender.RecipientScope.Department
+                id = PushNotificationSender.RecipientScope.Groups
                 ' This assigns the same list object and does not copy it.
                 recipients = departments
             ElseIf CDbl(section) = 1 Then
-                id = PushNotificationSender.RecipientScope.Staff
+                id = PushNotificationSender.RecipientScope.Sites
                 recipients.Clear()
                 recipients.AddRange(selectedStaff)
             End If

@@ -245,5 +245,21 @@ Partial Public Class frmNewLookMessageCentre
     Friend Shared Function GetStaffGrid(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookMessageCentre).nlGrdStaff
     End Function
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function IsAdminUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function CountRows(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function IsSystemEngineerUser(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
 End Class
 End Namespace

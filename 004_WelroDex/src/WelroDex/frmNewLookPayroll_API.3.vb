@@ -21,7 +21,7 @@ Partial Public Class frmNewLookPayroll_API
         Dim SeparatePayrollTS As String = GarviDex.Sites(site).SeparatePayrollForMainSite
 
         If SeparatePayrollTS <> "" Then
-            actualsite = GarviDex.Sites.GetSiteIndexFromSiteName(SeparatePayrollTS)
+            actualsite = GarviDex.Sites.IndexOf(SeparatePayrollTS)
 
             If actualsite = -1 Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "The separate payroll site '" & SeparatePayrollTS & "' set for '" & GarviDex.Sites(site).SiteName & "' could not be found.", MsgBoxStyle.Critical, Nothing)
@@ -34,7 +34,7 @@ Partial Public Class frmNewLookPayroll_API
         If Not origSubs Is Nothing Then
 
             For r As Integer = 0 To origSubs.Count - 1
-                If origSubs(r).siteName = GarviDex.Sites(actualsite).SiteName Then
+                If origSubs(r).Client = GarviDex.Sites(actualsite).SiteName Then
                     If origSubs(r).IsSubmitted Then
                         notSub = True
                         Exit For
@@ -47,7 +47,7 @@ Partial Public Class frmNewLookPayroll_API
         If Not paySubs Is Nothing Then
 
             For r As Integer = 0 To paySubs.Count - 1
-                If paySubs(r).siteName = GarviDex.Sites(site).SiteName Then
+                If paySubs(r).Client = GarviDex.Sites(site).SiteName Then
                     If paySubs(r).IsSubmitted Then
                         subPayNotAppr = True
                         Exit For

@@ -165,7 +165,7 @@ Partial Public Class frmNewLookPayroll_API
                         ' ReadSiteTimesheets must assign it for every site.
                         ReadSiteTimesheets(FromStartDate, SiteIndex, SiteNames, Submitted, Staff, SiteName, SiteCode)
                         ' FromStartDate is passed for both period arguments.
-                        TimesheetHelpers.TimesheetPrinter.PrintTimesheet(Me, PrintData, SecondPrintData, ThirdPrintData, SiteNames, Submitted, FromStartDate, FromStartDate, True, Staff, SiteName, SiteCode, Nothing, False, New List(Of Date), Submitted.PayGroups, False, SiteIndex, _comodFiles.LocOpts.Control.PrintByPayrollCode)
+                        TimesheetHelpers.TimesheetPrinter.PrintDetailShifts(Me, PrintData, SecondPrintData, ThirdPrintData, SiteNames, Submitted, FromStartDate, FromStartDate, True, Staff, SiteName, SiteCode, Nothing, False, New List(Of Date), Submitted.PayGroups, False, SiteIndex, _comodFiles.LocOpts.Control.PrintByPayrollCode)
                     Next
                 End Using
 
@@ -198,7 +198,7 @@ Partial Public Class frmNewLookPayroll_API
                         Dim SiteCode As String = ""
                         Dim SiteIndex As Integer = CInt(lvwSites.CheckedItems()(i).Tag)
                         ReadSiteTimesheets(FromStartDate, SiteIndex, SiteNames, Submitted, Staff, SiteName, SiteCode)
-                        TimesheetHelpers.TimesheetPrinter.PrintRoster(Me, PrintData, SecondPrintData, ThirdPrintData, SiteIndex, SiteCode, FromStartDate, False, Submitted, Staff)
+                        TimesheetHelpers.TimesheetPrinter.PrintTimesheetSummary(Me, PrintData, SecondPrintData, ThirdPrintData, SiteIndex, SiteCode, FromStartDate, False, Submitted, Staff)
                     Next
                 End Using
 
@@ -243,7 +243,7 @@ Partial Public Class frmNewLookPayroll_API
                         Dim SiteCode As String = ""
                         Dim SiteIndex As Integer = CInt(lvwSites.CheckedItems()(i).Tag)
                         ReadSiteTimesheets(FromStartDate, SiteIndex, SiteNames, Submitted, Staff, SiteName, SiteCode)
-                        TimesheetHelpers.TimesheetPrinter.PrintTimesheetSummary(Me, PrintData, SiteNames, Submitted, FromStartDate, FromStartDate, False, New List(Of Date), True, Staff, SiteName, SiteCode, False, Nothing, SiteIndex, _comodFiles.LocOpts.Control.PrintByPayrollCode)
+                        TimesheetHelpers.TimesheetPrinter.PrintDetailTimesheets(Me, PrintData, SiteNames, Submitted, FromStartDate, FromStartDate, False, New List(Of Date), True, Staff, SiteName, SiteCode, False, Nothing, SiteIndex, _comodFiles.LocOpts.Control.PrintByPayrollCode)
                     Next
                 End Using
 

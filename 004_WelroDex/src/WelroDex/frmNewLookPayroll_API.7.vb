@@ -52,7 +52,7 @@ Partial Public Class frmNewLookPayroll_API
     Private Sub ExportPayrollSettings(sender As Object, e As EventArgs)
         Dim GarviDexSettings As clGarviDexSettings
         Dim GlobalSettings As clGlobalSettings
-        Select Case _comodFiles.GarviDex.RunningParallelPayrolls()
+        Select Case _comodFiles.GarviDex.RunningParallelPayrolls
             Case True
 
                 ' The format swap below is made on the object returned by Clone, not on

@@ -53,5 +53,29 @@ Partial Public Class frmNewLookPayroll_API
     Friend Shared Sub SetNewListViewFontPaddingPoints(ByVal target As Object, ByVal value As Single)
         DirectCast(target, NewListView).FontPaddingPoints = value
     End Sub
+
+    Friend Shared Function GetBlackColour() As Color
+        Return Color.Black
+    End Function
+
+    Friend Shared Function GetRebrandBackColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+    End Function
+
+    Friend Shared Function GetRebrandForeColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+    End Function
+
+    Friend Shared Function GetRebrandMagentaColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_MAGENTA
+    End Function
+
+    Friend Shared Function ConvertStaffListForPrinting(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
 End Class
 End Namespace

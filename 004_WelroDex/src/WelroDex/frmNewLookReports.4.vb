@@ -17,7 +17,7 @@ Partial Public Class frmNewLookReports
     Private Sub ApplyRoundedStyle(sender As Object, e As EventArgs)
         ' This draws through a Graphics taken from the window handle rather than a Paint event, so
         ' the border is erased at the next repaint. Using disposes that Graphics.
-        Using g As Graphics = Graphics.FromHandle(nlpReports.Handle)
+        Using g As Graphics = Graphics.FromHwnd(nlpReports.Handle)
             modNewControls.SetRoundedRegion(nlpReports, 16)
             If modRebrand.ENABLE_REBRAND Then
                 modNewControls.DrawRoundedRectangle(nlpReports, g, GetRebrandMagenta(), 16)

@@ -34,5 +34,17 @@ Partial Public Class frmNewLookReports
         Friend Shared Function GetTopPanel(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookReports).pnlTop
         End Function
+
+        Friend Shared Function GetRebrandBackground() As Color
+            Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+        End Function
+
+        Friend Shared Function GetRebrandForeground() As Color
+            Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+        End Function
+
+        Friend Shared Function GetRebrandMagenta() As Color
+            Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_MAGENTA
+        End Function
 End Class
 End Namespace

@@ -98,7 +98,7 @@ Public Class frmNewLookRosterList
 
         SuspendLayout()
 
-        ControlHelpers.ControlHelper.SuspendDrawing(Me)
+        ControlTools.ControlLayout.SuspendDrawing(Me)
 
         Me.TemplateNames = TemplateNames
 
@@ -303,7 +303,7 @@ Public Class frmNewLookRosterList
 
         SetRosters(FutureDateCount + PreviousDateCount)
 
-        ControlHelpers.ControlHelper.ResumeDrawing(Me)
+        ControlTools.ControlLayout.ResumeDrawing(Me)
         Me.ResumeLayout()
         Me.Refresh()
         Me.Cursor = Cursors.Default
@@ -321,7 +321,7 @@ Public Class frmNewLookRosterList
 
         If _comodFiles.SiteSettings.RotatingRosters.Use Then Me.ncoCreateNew.Items.Add("Generate")
 
-        If QcYjqLa0Irl0hjHtZwJ.SalonHelper.IsSalonInUse() Then Me.ncoCreateNew.Items.Add("Simple Salon")
+        If QcYjqLa0Irl0hjHtZwJ.SalonUsage.IsSalonInUse() Then Me.ncoCreateNew.Items.Add("Simple Salon")
     End Sub
 
     Private Function GetDateRangeString(StartDate As Date) As String

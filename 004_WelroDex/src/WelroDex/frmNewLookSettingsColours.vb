@@ -12,6 +12,8 @@ Public Class frmNewLookSettingsColours
         AppSettings.ControlHelpers.ReplaceControl(btnExport, nbtExport)
         AppSettings.ControlHelpers.ReplaceControl(btnOK, nbtDone)
         AppSettings.ControlHelpers.ReplaceControl(btnCancel, nbtCancel)
+        ' The section strip tells its change through AddItemsChanged rather than an event.
+        nssMain.AddItemsChanged(AddressOf ShowSelectedPanel)
 
         Dim SelectedPayGroup As clGroups.clPayGroup = _comodFiles.Groups.At(Now)
 
@@ -86,7 +88,7 @@ Public Class frmNewLookSettingsColours
     ''' All six panels share one location and size. Exactly the one named by the selected item is
     ''' shown, and none is shown if the name matches no panel.
     ''' </summary>
-    Private Sub ShowSelectedPanel() Handles nssMain.ItemsChanged
+    Private Sub ShowSelectedPanel()
         nlpStandard.Visible = nssMain(False) = "Standard"
         nlpDepartments.Visible = nssMain(False) = "Departments"
         nlpRoles.Visible = nssMain(False) = "Roles"

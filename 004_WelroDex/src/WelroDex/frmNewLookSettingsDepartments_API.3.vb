@@ -26,7 +26,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
         ControlHelpers.ReplaceControl(Me.btnDepartmentCreate, Me.nbtCreate)
         ControlHelpers.ReplaceControl(Me.btnMoveDeptUp, Me.nbtUp)
         ControlHelpers.ReplaceControl(Me.btnMoveDeptDown, Me.nbtDown)
-        ControlHelpers.ReplaceControl(Me.btnAddImage, Me.nbtnAddImage)
+        ControlHelpers.ReplaceControl(Me.btnAddImage, Me.nlbtnAddImage)
         ControlHelpers.ReplaceControl(Me.pnlImage, Me.nlpnlImage)
         ControlHelpers.ReplaceControl(Me.btnRemoveImage, Me.nlbtnRemoveImage)
         ControlHelpers.ReplaceControl(Me.pbDept, Me.nlpbDept)
@@ -81,15 +81,15 @@ Partial Public Class frmNewLookSettingsDepartments_API
 
             Me.nckPromptDeptAtClockOn.Checked = _comodFiles.SiteSettings.PromptForDeptAtClockon
 
-            Me.nckPromptRoleAtClockon.Enabled = CBool(Me.nckPromptDeptAtClockOn.Checked)
-            Me.nckPromptRoleAtClockon.Visible = Not _comodFiles.GarviDex.Custom.NoPromptForClockOnRoleOnDesktop
+            Me.nchkDeptRequiredAtClockin.Enabled = CBool(Me.nckPromptDeptAtClockOn.Checked)
+            Me.nchkDeptRequiredAtClockin.Visible = Not _comodFiles.GarviDex.Custom.NoPromptForClockOnRoleOnDesktop
             ' This is ticked only when role or department is mandatory and the custom flag does
             ' not hide the role prompt.
-            Me.nckPromptRoleAtClockon.Checked = If(_comodFiles.SiteSettings.ClockRoleDeptMandatory,
+            Me.nchkDeptRequiredAtClockin.Checked = If(_comodFiles.SiteSettings.ClockRoleDeptMandatory,
                                                    Not _comodFiles.GarviDex.Custom.NoPromptForClockOnRoleOnDesktop,
                                                    False)
 
-            Me.uctGroupFilteringTime(False) = _comodFiles.SiteSettings.AllowDeptFilteringInTime
+            Me.nckShowDeptFilter(False) = _comodFiles.SiteSettings.AllowDeptFilteringInTime
             Me.nckShowClockedInRegardless.Checked = Not _comodFiles.SiteSettings.DisableShowingStaffFromFilter
 
             ' Issue 0001155: can now forcibly disable UseLinkedRoles using a managerial switch
@@ -128,7 +128,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
         ' Both go to Write, so this order must be kept.
         ConvertFromclSiteSettings(usSettings, _comodFiles.SiteSettings)
         _comodFiles.SiteSettings.PromptForDeptAtClockon = Me.nckPromptDeptAtClockOn.Checked
-        _comodFiles.SiteSettings.AllowDeptFilteringInTime = Me.uctGroupFilteringTime(False)
+        _comodFiles.SiteSettings.AllowDeptFilteringInTime = Me.nckShowDeptFilter(False)
         _comodFiles.SiteSettings.DisableShowingStaffFromFilter = Not Me.nckShowClockedInRegardless.Checked
 
         ' Issue 0001155: can now forcibly disable UseLinkedRoles using a managerial switch
@@ -136,8 +136,8 @@ Partial Public Class frmNewLookSettingsDepartments_API
 
         ' The role checkbox is disabled when the department prompt is off. In that case the stored
         ' ClockRoleDeptMandatory is left unchanged rather than cleared.
-        If Me.nckPromptRoleAtClockon.Enabled Then
-            _comodFiles.SiteSettings.ClockRoleDeptMandatory = Me.nckPromptRoleAtClockon.Checked
+        If Me.nchkDeptRequiredAtClockin.Enabled Then
+            _comodFiles.SiteSettings.ClockRoleDeptMandatory = Me.nchkDeptRequiredAtClockin.Checked
         End If
 
         siteSettings = New API.Core.UserSettings
@@ -180,7 +180,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
 
         ' The role checkbox is usable only while the department prompt is ticked, the same rule as
         ' on load.
-        Me.nckPromptRoleAtClockon.Enabled = CBool(Me.nckPromptDeptAtClockOn.Checked)
+        Me.nchkDeptRequiredAtClockin.Enabled = CBool(Me.nckPromptDeptAtClockOn.Checked)
 
     End Sub
 
@@ -193,7 +193,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
         ShowFormDialog(dfLink, Me)
         ' OrElse keeps a modification flagged by earlier edits even when the linking dialog
         ' changed nothing.
-        _deptsModified = _deptsModified OrElse dfLink.DeptsModified
+        mDepartmentsUpdated = mDepartmentsUpdated OrElse dfLink.DeptsModified
 
     End Sub
 

@@ -39,7 +39,7 @@ Partial Public Class frmNewLookSettingsGeneral
             _comodFiles.SiteSettings.TCP.ShowWhenLate = nckLateMessage(False)
             _comodFiles.SiteSettings.TCP.LateMinutes = CInt(nudLateMessage.Value)
             _comodFiles.SiteSettings.EnableMobileClockProximityCheck = nlchkEnableMobileProximityCheck.Checked
-            _comodFiles.SiteSettings.EnableMobileClockingByDefault = nckEnableMobileClockingByDefault.Checked
+            _comodFiles.SiteSettings.EnableMobileClockingByDefault = nlchkMobileClockingByDefault.Checked
             _comodFiles.SiteSettings.StaffOnboardingEnabled = nckEnableOnboarding.Checked
 
             _comodFiles.GlobalSettings.Roster.EnableSearchingContextMenu = nckEnableSearching.Checked
@@ -68,12 +68,12 @@ Partial Public Class frmNewLookSettingsGeneral
 
         ' This runs after everything is saved. Both answers exit here, so neither the roster
         ' refresh nor Me.Close runs, and on Cancel the form stays open.
-        If nckUseLegacyLook.Checked Then
+        If nckLegacyLook.Checked Then
             ' DefaultButton2 makes Cancel the default, so pressing Enter does not switch the look.
             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.OK Then
-                _comodSerialise.ReadMachine()
+                _comodSerialise.ReadMachineSettings()
                 _comodFiles.Machine.UseNewLook = False
-                _comodSerialise.WriteMachine()
+                _comodSerialise.WriteMachineSettings()
 
                 ' The forms are copied to a list first, because closing a form changes OpenForms
                 ' while it is being walked.
@@ -87,7 +87,7 @@ Partial Public Class frmNewLookSettingsGeneral
                     formsToClose(closeIndex).Close()
                 Next
             Else
-                nckUseLegacyLook.Checked = False
+                nckLegacyLook.Checked = False
             End If
             Exit Sub
         End If

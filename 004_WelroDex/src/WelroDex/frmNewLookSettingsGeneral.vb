@@ -32,8 +32,8 @@ Partial Public Class frmNewLookSettingsGeneral
             'Load UI from settings
             ReadLocOpts(Me, , )
             _aaaModeEnabled = LocOpts.Roster.AAAMode
-            nephMyEmail.Text = LocOpts.MyEmailAddress
-            chkStaffSortedByFirstNames.Checked = Not LocOpts.ShowSurnameLast
+            ntbReplyTo.Text = LocOpts.MyEmailAddress
+            nckShowSurnamesFirst.Checked = Not LocOpts.ShowSurnameLast
             ' A setting that cannot be converted or lies outside the control's range falls back to
             ' 30 minutes.
             Try
@@ -46,8 +46,8 @@ Partial Public Class frmNewLookSettingsGeneral
             nraSales.Checked = SiteSettings.UseSales
             ' The two radio buttons are set as opposites, so exactly one is checked.
             nraGP.Checked = Not SiteSettings.UseSales
-            chkHighlightDailyWagePcntAboveTolerance.Checked = SiteSettings.HighlightAboveWageTolerance
-            nudWageTolerance.Value = CDec(SiteSettings.WagePercentTolerance)
+            nckHighlightWagePcnt.Checked = SiteSettings.HighlightAboveWageTolerance
+            nudWagePcnt.Value = CDec(SiteSettings.WagePercentTolerance)
             If Depts.Use Then
                 nckWagePcntByDept.Checked = SiteSettings.SiteLevelSalesByDepartment
             Else
@@ -56,24 +56,24 @@ Partial Public Class frmNewLookSettingsGeneral
             End If
             With SiteSettings
                 nckDisplayClockNotes.Checked = .EnableClockNotes
-                nudClockNotesTimeLimit.Value = CDec(.SecondsForClockNotes)
-                chkShowWhenLate.Visible = GarviDex.LateClockMessage
-                chkShowWhenLate.Checked = .TCP.ShowWhenLate
-                nudClockLateNotificationTimeout.Value = CDec(.TCP.LateMinutes)
+                nudClockNotesSecs.Value = CDec(.SecondsForClockNotes)
+                nckLateMessage.Visible = GarviDex.LateClockMessage
+                nckLateMessage.Checked = .TCP.ShowWhenLate
+                nudLateMessage.Value = CDec(.TCP.LateMinutes)
                 nlchkEnableMobileProximityCheck.Visible = GarviDex.EnableMobileApp
                 nlchkEnableMobileProximityCheck.Checked = .EnableMobileClockProximityCheck
                 nlchkMobileClockingByDefault.Visible = GarviDex.EnableMobileApp
                 nlchkMobileClockingByDefault.Checked = .EnableMobileClockingByDefault
             End With
-            chkEnableSearchingContextMenu.Checked = GlobalSettings.Roster.EnableSearchingContextMenu
+            nckEnableSearching.Checked = GlobalSettings.Roster.EnableSearchingContextMenu
             nckEnterTimesManually.Checked = GlobalSettings.Roster.EnableManualTime
             nckDepartments.Visible = (GarviDex.DepartmentOption = modEnums.enmDeptOptions.ALLOW_SETUP_AT_SITE)
             nckDepartments.Checked = Depts.Use
-            nckUseQualifications.Checked = GlobalSettings.Roster.UseQualifications
+            nckQualifications.Checked = GlobalSettings.Roster.UseQualifications
             With LocOpts.Roster
-                nchkOverrideNewLookFlexGridRB.Checked = .NLRosterTabsOverride
-                nlRBSample.Font = New Font(nlRBFontPlus.Font.FontFamily, .NlRosterTabFontSize, FontStyle.Bold)
-                nlRBSample.Width = .NLRosterTabWidth
+                nlRBResize.Checked = .NLRosterTabsOverride
+                nlRB.Font = New Font(nlRBFontPlus.Font.FontFamily, .NlRosterTabFontSize, FontStyle.Bold)
+                nlRB.Width = .NLRosterTabWidth
             End With
             ' The update button also shows when no user is logged in, even if the mobile app is
             ' off.

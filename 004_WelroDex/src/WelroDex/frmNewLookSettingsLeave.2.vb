@@ -143,13 +143,13 @@ Partial Public Class frmNewLookSettingsLeave
         '
         '_lbldeleted
         '
-        Me._lbldeleted.BackColor = System.Drawing.Color.PaleVioletRed
-        Me._lbldeleted.Location = New System.Drawing.Point(-132, -43)
+        Me.lbldeleted.BackColor = System.Drawing.Color.PaleVioletRed
+        Me.lbldeleted.Location = New System.Drawing.Point(-132, -43)
         '
         '_lblclash
         '
-        Me._lblclash.BackColor = System.Drawing.Color.Orange
-        Me._lblclash.Location = New System.Drawing.Point(-195, -43)
+        Me.lblclash.BackColor = System.Drawing.Color.Orange
+        Me.lblclash.Location = New System.Drawing.Point(-195, -43)
         '
         'NewLabel
         '

@@ -12,5 +12,13 @@ Partial Class frmNewLookSettingsPayrollConnection
         nlpCompanyFiles.Visible = (DirectCast(GetMainSection(Me), ClientControls.ButtonListPanel)(False) = ConnectionStateStore.ResourceText)
         nlpOptions.Visible = (DirectCast(GetMainSection(Me), ClientControls.ButtonListPanel)(False) = StringTable.StringTable.GetMessageText(289208))
     End Sub
+    ''' <summary>
+    ''' The caption of the company-files section for the payroll format on show; it names that
+    ''' section in the section strip and picks its panel.
+    ''' </summary>
+    Private NotInheritable Class ConnectionStateStore
+        Friend Shared ResourceText As String = ""
+    End Class
+
 End Class
 End Namespace

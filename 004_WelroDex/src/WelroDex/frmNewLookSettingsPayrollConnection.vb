@@ -1525,6 +1525,18 @@ Namespace WelroDex
         Friend Shared Function GetUpdateRatesRadio(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraUpdateRates
         End Function
+
+        Friend Shared Sub SetGroupCheckText(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, uctGroupCheck).Text = DirectCast(value, String)
+        End Sub
+
+        Friend Shared Sub SetGroupOptionText(ByVal target As Object, ByVal value As Object)
+            DirectCast(target, uctGroupOption).Text = DirectCast(value, String)
+        End Sub
+
+        Friend Shared Function IsLoggedInAsSystemEngineer(ByVal access As Object) As Boolean
+            Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+        End Function
     End Class
 
 End Namespace

@@ -3,6 +3,25 @@ Namespace WelroDex
 Partial Class frmNewLookSettingsPublicHolidays
     Inherits WelroDex.frmPubHols
 
+    ''' <summary>
+    ''' The holidays of an area (all holidays for ""), in the new look: the base form takes the area
+    ''' and builds its controls, the new-look ones laid over them are swapped in, and the caption the
+    ''' base form gave is put back after this form's own layout set its name.
+    ''' </summary>
+    Public Sub New(ByVal AreaName As String)
+        MyBase.New(AreaName)
+        Dim caption As String = Me.Text
+        InitializeComponent()
+        AppSettings.ControlHelpers.CopyListViewSettings(lvwPubHols, nlvPubHols, True)
+        AppSettings.ControlHelpers.ReplaceControl(btnAdd, nbtCreate)
+        AppSettings.ControlHelpers.ReplaceControl(btnDelete, nbtDelete)
+        AppSettings.ControlHelpers.ReplaceControl(btnOK, nbtDone)
+        AppSettings.ControlHelpers.ReplaceControl(btnCancel, nbtCancel)
+        AppSettings.ControlHelpers.ReplaceControl(btnDownload, nbtDownload)
+        AppSettings.ControlHelpers.ReplaceControl(chkHideAll, nckLocal)
+        Me.Text = caption
+    End Sub
+
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -80,7 +80,7 @@ Public Class frmNewLookSettingsRoles
     ''' Write settings to database
     ''' </summary>
     Protected Overrides Sub WriteSiteSettingsForNewLook()
-        With currentUserSettings
+        With _userSettings
             .ClockReqRoleDept = Me.nchkRoleSelectionRequired.Checked
             .PromptRoleAtClockon = Me.nckPromptRoleAtClockOn.Checked
         End With

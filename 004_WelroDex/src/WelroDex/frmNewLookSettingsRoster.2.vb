@@ -18,17 +18,17 @@ Partial Public Class frmNewLookSettingsRoster
             Dim u As New Utils
             Dim activeuser As String = Username
 
-            Dim c As New ObsaTo.cls_v2_WlCustomerSitesList(activeuser)
+            Dim c As cls_WlCustomerSitesList = modSportal.GetSportalSiteRec(activeuser)
 
             'Set values
-            c.EnablePubchange = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkPubChangesEnabled.Checked)
-            c.TreatFirstPubasPubchange = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkFirstPubasChange.Checked)
-            c.RequireConfirm = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkRequireConfirm.Checked)
-            c.SendEmailOnApproval = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkSendEmailOrPush.Checked)
-            c.SendEmailOnPubchangebyDept = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkSCUseDeptsEmail.Checked)
-            c.UsePubChangeFooter = ObsaTo.modSportal_SharedClasses.BoolToYN(nchkUseFooter.Checked)
+            c.EnablePubchange = modSportal_SharedClasses.BoolToYN(nchkPubChangesEnabled.Checked)
+            c.TreatFirstPubasPubchange = modSportal_SharedClasses.BoolToYN(nchkFirstPubasChange.Checked)
+            c.RequirePubChangeConfirm = modSportal_SharedClasses.BoolToYN(nchkRequireConfirm.Checked)
+            c.SendEmailOnPubchange = modSportal_SharedClasses.BoolToYN(nchkSendEmailOrPush.Checked)
+            c.SendEmailOnPubchangebyDept = modSportal_SharedClasses.BoolToYN(nchkSCUseDeptsEmail.Checked)
+            c.UsePubChangeFooter = modSportal_SharedClasses.BoolToYN(nchkUseFooter.Checked)
             c.PubChangeFooter = txtPubChangeFoot.Text
-            c.Save(UpdateTypes.Edit)
+            c.DoUpdate(clsDbUpdate.UpdateTypes.Edit)
 
             Dim strPubFieldInserts As String = StringTable.GetMessageText(946252)
             Dim strPubchangeTableInsert As String = StringTable.GetMessageText(947660) & u.Squote(activeuser) & StringTable.GetMessageText(947808)
@@ -48,9 +48,9 @@ Partial Public Class frmNewLookSettingsRoster
 
                 For i As Integer = 1 To grdSCDeptEmails.Rows.Count - 1
 
-                    Dim dept As String = CStr(u.EscapeSqlText(CStr(grdSCDeptEmails(i, CStr(ResolveResourceText(44968))))))
-                    Dim deptEmail As String = CStr(u.ToDbValue(grdSCDeptEmails(i, CStr(ResolveResourceText(339376)))))
-                    Dim deptPush As String = CStr(u.ToDbValue(grdSCDeptEmails(i, CStr(ResolveResourceText(948078)))))
+                    Dim dept As String = CStr(u.EscapeSql(CStr(grdSCDeptEmails(i, CStr(ResolveResourceText(44968))))))
+                    Dim deptEmail As String = CStr(u.DBValue(grdSCDeptEmails(i, CStr(ResolveResourceText(339376)))))
+                    Dim deptPush As String = CStr(u.DBValue(grdSCDeptEmails(i, CStr(ResolveResourceText(948078)))))
 
                     strPubchangeTableInsert = strPubchangeTableInsert & StringTable.GetMessageText(12150) & strPubFieldInserts
                     strPubchangeTableInsert = strPubchangeTableInsert.Replace(CStr(ResolveResourceText(798424)), activeuser.Replace("'", "''"))

@@ -738,5 +738,9 @@ Partial Class frmNewLookSettingsRoster
     Friend Shared Function GetSortingCombo(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookSettingsRoster).ncoSorting
     End Function
+
+    Friend Shared Function IsSystemEngineerAccess(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
 End Class
 End Namespace

@@ -77,13 +77,13 @@ Partial Public Class frmNewLookSettingsTimesheets
             ' ClockOutTolerance fill the roster controls or the clock controls, depending on the
             ' method.
             If defaults.DefaultMethod = 0 OrElse defaults.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES OrElse defaults.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER_INCLUDING_EMPLOYEES_WITH_CLOCK_TIMES Then
-                nudRosterInLeeway.Value = defaults.ClockInTolerance
+                nudInLate.Value = defaults.ClockInTolerance
                 nudOutEarly.Value = defaults.ClockOutTolerance
                 nudInEarly.Value = defaults.ClockInEarlyTolerance
                 nudOutLate.Value = defaults.ClockOutLateTolerance
                 nraPayByRoster.Checked = True
-                nckExcludeNoClockTimes.Checked = (defaults.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES)
-                nckIncludeClockTimes.Checked = (defaults.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER_INCLUDING_EMPLOYEES_WITH_CLOCK_TIMES)
+                nckClearNoClock.Checked = (defaults.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES)
+                nckIncludeClockNoRoster.Checked = (defaults.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER_INCLUDING_EMPLOYEES_WITH_CLOCK_TIMES)
             Else
                 nudInLeeway.Value = defaults.ClockInTolerance
                 nudOutLeeway.Value = defaults.ClockOutTolerance
@@ -94,12 +94,12 @@ Partial Public Class frmNewLookSettingsTimesheets
 
             ' This must follow the option settings above. Adjustment is enabled only when clock
             ' times drive pay.
-            pnlAdjust.Enabled = nraPayByClock.Checked OrElse nckIncludeClockTimes.Checked
+            pnlAdjust.Enabled = nraPayByClock.Checked OrElse nckIncludeClockNoRoster.Checked
 
             Try
-                cboAdjustMinutes.Text = _comodFiles.SiteSettings.AutoAdjustMinutes.ToString
+                ncoAdjust.Text = _comodFiles.SiteSettings.AutoAdjustMinutes.ToString
             Catch ex As Exception
-                cboAdjustMinutes.SelectedIndex = 0
+                ncoAdjust.SelectedIndex = 0
             End Try
 
             ' End-of-day actions are loaded only when role or department is prompted at clock-on.
@@ -116,7 +116,7 @@ Partial Public Class frmNewLookSettingsTimesheets
                 Select Case _comodFiles.SiteSettings.EndOfDayActions
                     Case clSiteSettings.enUMEndofDayActionsFromClockon.FILL_ONLY_WITHIN_CLOCK_INTERVAL
                         nckUseClockDept(False) = True
-                        nckFillWithinClockInterval.Checked = True
+                        nckSplitDept.Checked = True
                     Case clSiteSettings.enUMEndofDayActionsFromClockon.REPLACE_WITH_CLOSEST_CLOCK_INTERVAL
                         nckUseClockDept(False) = True
                         nckSplitDept.Checked = False
@@ -137,9 +137,9 @@ Partial Public Class frmNewLookSettingsTimesheets
             End Try
 
             Try
-                nudBreakLongerThan.Value = _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan
+                nudBreakLonger.Value = _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan
             Catch ex As Exception
-                nudBreakLongerThan.Value = nudBreakLongerThan.Minimum
+                nudBreakLonger.Value = nudBreakLonger.Minimum
             End Try
 
             nckSnapPaid.Checked = _comodFiles.SiteSettings.SnapPaid

@@ -86,7 +86,7 @@ Namespace WelroDex
                     q.ClockInTolerance = CInt(nudInLeeway.Value)
                     q.ClockOutTolerance = CInt(nudOutLeeway.Value)
                     q.UseBreakTolerance = True
-                    q.BreakTolerance = CInt(nudBreakTolerance.Value)
+                    q.BreakTolerance = CInt(nudBreakLeeway.Value)
                 End If
                 q = Nothing
 
@@ -102,7 +102,7 @@ Namespace WelroDex
 
                 _comodFiles.SiteSettings.Breaks.Use = nckInsertBreaks(False)
                 _comodFiles.SiteSettings.Breaks.InsertMinutes = CInt(nudBreakMins.Value)
-                _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan = CInt(nudBreakTime.Value)
+                _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan = CInt(nudBreakLonger.Value)
                 _comodFiles.SiteSettings.SnapPaid = nckSnapPaid.Checked
                 _comodFiles.SiteSettings.OnlyShowWorkedHours = nchkOnlyShowWorkedHours.Checked
                 _comodFiles.SiteSettings.TSNotesByDept = nchkNotesPerDept.Checked

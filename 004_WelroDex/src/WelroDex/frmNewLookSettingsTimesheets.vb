@@ -77,5 +77,13 @@ Partial Public Class frmNewLookSettingsTimesheets
     Friend Shared Function GetNraHeadOffice(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookSettingsTimesheets).nraHeadOffice
     End Function
+
+    Friend Shared Sub SetGroupOptionText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctGroupOption).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SaveLocalOptions(ByVal form As Object)
+        Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
+    End Sub
 End Class
 End Namespace

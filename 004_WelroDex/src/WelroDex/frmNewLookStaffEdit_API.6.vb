@@ -14,7 +14,7 @@ Partial Public Class frmNewLookStaffEdit_API
         scrMain.BackColor = ModNewLookColours.REBRAND_BG
 
         ngrRates.BackColor = ModNewLookColours.REBRAND_BG
-        Me.grpDepartments.BackColor = ModNewLookColours.REBRAND_BG
+        Me.ngrDepartments.BackColor = ModNewLookColours.REBRAND_BG
 
         ngrAllowDeduct.BackgroundColor = ModNewLookColours.REBRAND_BG
 
@@ -93,6 +93,14 @@ Partial Public Class frmNewLookStaffEdit_API
         ApplyPanelVisibility()
     End Sub
 
+    ' The side-menu keys of the sections that have no literal key in ApplyPanelVisibility.
+    Private Const PayrollDetails As String = "Payroll Details"
+    Private Const Rostering As String = "Rostering"
+    Private Const StaffOptions As String = "Staff Options"
+    Private Const Accruals As String = "Accruals"
+    Private Const StaffNotes As String = "Staff Notes"
+    Private Const Payment As String = "Payment"
+
     ''' <summary>
     ''' Each panel is shown only while the side-menu selection equals its key. Literal keys such as
     ''' "pnlOverrides" and "nlpSuper" must match the menu entries exactly, or that panel never
@@ -135,14 +143,14 @@ Partial Public Class frmNewLookStaffEdit_API
         Me.ntbSurname.Enabled = False
         Me.ndtDOB.Enabled = False
         Me.ncoGender.Enabled = False
-        Me.grpTerminate.Enabled = False
+        Me.ngcTerminate.Enabled = False
         Me.ncoPayGroup.Enabled = False
         Me.pnlPayLevel.Enabled = False
         Me.ncoPayLevel.Enabled = False
-        Me.nckPayLevelAutoAdjust.Enabled = False
+        Me.ncoPayLevelAutoAdjust.Enabled = False
         Me.ndtPayLevelAutoAdjust.Enabled = False
         Me.nlvEntitlements.Enabled = False
-        Me.grpAllowDeduct.Enabled = False
+        Me.ngrAllowDeduct.Enabled = False
         Me.nckManualHours.Enabled = Not _comodFiles.GarviDex.CentralisedPayrollBureau OrElse _comodFiles.GarviDex.ThisLocationIsPayrollBureau
         Me.nckOverrideHours.Enabled = Not _comodFiles.GarviDex.CentralisedPayrollBureau OrElse _comodFiles.GarviDex.ThisLocationIsPayrollBureau
         Me.nckNotToPayroll.Enabled = False

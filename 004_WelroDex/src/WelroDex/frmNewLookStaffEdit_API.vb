@@ -1406,5 +1406,190 @@ Partial Public Class frmNewLookStaffEdit_API
     Friend Shared Function GetSplitCount(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of ObsaTo.Core.ShiftTemplate.Split)).Count
     End Function
+
+    Friend Shared Function GetDateValue(ByVal target As Object) As Object
+        Return DirectCast(target, NewuctDate).Value
+    End Function
+
+    Friend Shared Function GetSortedComboText(ByVal target As Object) As Object
+        Return DirectCast(target, uctSortedCombo).Text
+    End Function
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function ShowMessage(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function CompareDecimals2(ByVal first As Decimal, ByVal second As Decimal) As Integer
+        Return Decimal.Compare(first, second)
+    End Function
+
+    Friend Shared Function TextToDate(ByVal text As Object) As Date
+        Return CDate(text)
+    End Function
+
+    Friend Shared Function ReadAccountNameLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblAccountName
+    End Function
+
+    Friend Shared Function ReadAccountNameTextBox0(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtAccountName_0
+    End Function
+
+    Friend Shared Function ReadAccountNoTextBox0(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtAccountNo_0
+    End Function
+
+    Friend Shared Function ReadBsbTextBox0(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtBSB_0
+    End Function
+
+    Friend Shared Function ReadDepartmentCombo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ncoDepartment
+    End Function
+
+    Friend Shared Function ReadDepartmentsGroup(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ngrDepartments
+    End Function
+
+    Friend Shared Function ReadDollarsLabel0(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblDollars_0
+    End Function
+
+    Friend Shared Function ReadDollarsLabel1(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblDollars_1
+    End Function
+
+    Friend Shared Function ReadDollarsLabel2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblDollars_2
+    End Function
+
+    Friend Shared Function ReadFundAbn(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundABN
+    End Function
+
+    Friend Shared Function ReadFundAccountName(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundAccountName
+    End Function
+
+    Friend Shared Function ReadFundAddressLine1(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundAddressLine1
+    End Function
+
+    Friend Shared Function ReadFundAddressLine2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundAddressLine2
+    End Function
+
+    Friend Shared Function ReadFundBsb(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundBSB
+    End Function
+
+    Friend Shared Function ReadFundName(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundName
+    End Function
+
+    Friend Shared Function ReadFundPostcode(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundPostcode
+    End Function
+
+    Friend Shared Function ReadFundState(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).cboFundState
+    End Function
+
+    Friend Shared Function ReadFundSuburb(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundSuburb
+    End Function
+
+    Friend Shared Function ReadFundUsIorEsaLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblFundUSIorESA
+    End Function
+
+    Friend Shared Function ReadManualHoursCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ManualHoursCheck
+    End Function
+
+    Friend Shared Function ReadMemberNoLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblMemberNo
+    End Function
+
+    Friend Shared Function ReadMinHoursUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nudMinHours
+    End Function
+
+    Friend Shared Function ReadNckManualHours(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nckManualHours
+    End Function
+
+    Friend Shared Function ReadOverrideEmailValue(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ntxtOverrideEmailValue
+    End Function
+
+    Friend Shared Function ReadOverrideExcludeFromBudgetsSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nchkOverrideExcludeFromBudgetsSet
+    End Function
+
+    Friend Shared Function ReadOverrideExcludeFromBudgetsValue(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nchkOverrideExcludeFromBudgetsValue
+    End Function
+
+    Friend Shared Function ReadOverrideHideOnClockListValue(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nchkOverrideHideOnClockListValue
+    End Function
+
+    Friend Shared Function ReadOverrideMobileSet(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nchkOverrideMobileSet
+    End Function
+
+    Friend Shared Function ReadOverrideMobileValue(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ntxtOverrideMobileValue
+    End Function
+
+    Friend Shared Function ReadPayLevelAutoAdjust(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ncoPayLevelAutoAdjust
+    End Function
+
+    Friend Shared Function ReadPercentLabel1(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblPercent_1
+    End Function
+
+    Friend Shared Function ReadPercentLabel2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).lblPercent_2
+    End Function
+
+    Friend Shared Function ReadShiftPerWeekUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nlupdShiftPerWeek
+    End Function
+
+    Friend Shared Function ReadSplitByPercentCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).chkSplitByPercent
+    End Function
+
+    Friend Shared Function ReadSplitPanel2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).pnlSplit_2
+    End Function
+
+    Friend Shared Function ReadStaffNotes(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ntbStaffNotes
+    End Function
+
+    Friend Shared Function ReadUpdSplit(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).updSplit
+    End Function
+
+    Friend Shared Function ReadUpdWdl(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).updWDL
+    End Function
+
+    Friend Shared Function GetSortedComboKey(ByVal combo As Object) As Object
+        Return DirectCast(combo, Global.WelroDex.uctSortedCombo).SelectedKey
+    End Function
+
+    Friend Shared Function IndexOfSite(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
 End Class
 End Namespace

@@ -92,8 +92,8 @@ Public Class frmNewLookTimesheetList
         Dim Scroll As Integer
 
         Me.SuspendLayout()
-        ' This must stay paired with ResumeRepaint below, or the form stops painting.
-        Call ControlHelpers.ControlHelper.StopRepaint(Me) ' -- Do not repaint the form until it's completed.
+        ' This must stay paired with ResumeDrawing below, or the form stops painting.
+        Call ControlTools.ControlLayout.SuspendDrawing(Me) ' -- Do not repaint the form until it's completed.
 
         ' -- Clear the controls within the pnlCurrentRosters and pnlPreviousRosters panels.
         pnlPreviousRosters.Controls.Clear()
@@ -198,9 +198,9 @@ Public Class frmNewLookTimesheetList
         pnlPreviousRosters.BackColor = System.Drawing.Color.Red
 
         ' -- Repaint form now that all control changes have been made.
-        Call ControlHelpers.ControlHelper.ResumeRepaint(Me)
+        Call ControlTools.ControlLayout.ResumeDrawing(Me)
 
-        ' -- Put this after Calling ResumeRepaint(Me) or it does not repaint
+        ' -- Put this after Calling ResumeDrawing(Me) or it does not repaint
         Me.ResumeLayout()
     End Sub
 
@@ -403,7 +403,7 @@ Public Class frmNewLookTimesheetList
         '      - the user has permission, and
         '      - un-submitting is allowed and timesheets are submitted.
 
-        nlbtUnsubmitTimesheet.Visible = If(_comodFiles.Access.IsSystemEngineer, True, If(_comodFiles.Access.Allowed(enumUserPerm.SUBMIT_TIMESHEETS) OrElse _comodFiles.Access.IsAdmin(), If(_comodFiles.GarviDex.AllowUnsubmit, _comodFiles.LocOpts.Time.Submitting.Method <> enumTimesheetSubmissionMethod.NONE, False), False))
+        nlbtUnsubmitTimesheet.Visible = If(_comodFiles.Access.IsSystemEngineer, True, If(_comodFiles.Access.Allowed(enumUserPerm.SUBMIT_TIMESHEETS) OrElse _comodFiles.Access.IsAdmin(), If(_comodFiles.GarviDex.AllowUnsubmit, _comodFiles.LocOpts.Time.Submitting.Method <> modEnums.enmSubmittingMethod.NO_SUBMIT, False), False))
     End Sub
 
     Private Sub pnlCurrentItemHeading_Paint(sender As Object, e As PaintEventArgs) Handles pnlCurrentItemHeading.Paint

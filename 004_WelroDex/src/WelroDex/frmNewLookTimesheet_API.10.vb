@@ -12,7 +12,7 @@ Partial Public Class frmNewLookTimesheet_API
         Dim tsOriginal As Timesheet
         Dim lstCalcCols As List(Of String)
         Dim payGroup As PayGroup
-        Dim grpcol As EightFourTwoWeekBaseTS
+        Dim grpcol As AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS
         Dim objGroupCalc As List(Of clGroups.clCalc)
         Dim strRowKey As String
         Dim strRosterText As String

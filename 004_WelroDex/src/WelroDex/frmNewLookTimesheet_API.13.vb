@@ -157,7 +157,7 @@ Partial Public Class frmNewLookTimesheet_API
                         _comodSerialise.StandAloneWriteTimesheet(Me, Cloud.Session.modSession.Username, StartDate, App.RosterHelpers.CurrentStaff, Nothing, False, loadedOriginal, loadedTimesheet, True, True, True, False)
                     End If
 
-                    If PayrollExport.PayrollExporter.ExportTimesheet(Me, useParallelFormat, submitSettings, globalCopy.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, StartDate, Nothing, loadedOriginal, loadedTimesheet, PrimaryPayDetails, SecondaryPayDetails, True, False, True) Then
+                    If PayrollExport.PayrollExporter.ProcessSubmitted(Me, useParallelFormat, submitSettings, globalCopy.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, StartDate, Nothing, loadedOriginal, loadedTimesheet, PrimaryPayDetails, SecondaryPayDetails, True, False, True) Then
                         RaiseEvent NeedsClose()
                     End If
                 End If
@@ -280,7 +280,7 @@ Partial Public Class frmNewLookTimesheet_API
 
                     ' If ExportTimesheet returns False, the submit workflow runs on the same copy
                     ' before the form is asked to close.
-                    If Not PayrollExport.PayrollExporter.ExportTimesheet(Me, useParallelFormat, submitSettings, globalCopy.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, StartDate, Nothing, _originalTimesheet, timesheetCopy, PrimaryPayDetails, SecondaryPayDetails, False, False, False) Then
+                    If Not PayrollExport.PayrollExporter.ProcessSubmitted(Me, useParallelFormat, submitSettings, globalCopy.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, StartDate, Nothing, _originalTimesheet, timesheetCopy, PrimaryPayDetails, SecondaryPayDetails, False, False, False) Then
                         RunSubmitWorkflow(Me, submitSettings, StartDate, Nothing, _originalTimesheet, timesheetCopy, False, False, False, False)
                         RaiseEvent NeedsClose()
                     Else

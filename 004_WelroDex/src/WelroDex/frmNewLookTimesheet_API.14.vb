@@ -190,7 +190,7 @@ Partial Public Class frmNewLookTimesheet_API
 			submitTimesheet = ObsaTo.Core.JSONDeserialise(Of ObsaTo.Core.Timesheet)(CStr(SerialiseToJson(_timesheet, New String() {})))
 		End If
 
-		PayrollExport.PayrollExporter.ExportSubmittedTimesheet(Me, False, _comodFiles.GarviDex, _comodFiles.GlobalSettings.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName,
+		PayrollExport.PayrollExporter.ProcessSubmitted(Me, False, _comodFiles.GarviDex, _comodFiles.GlobalSettings.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName,
 			WelroDex.Cloud.Session.modSession.Username, StartDate, Nothing, _originalTimesheet, submitTimesheet, PrimaryPayDetails, SecondaryPayDetails, False, True, True)
 
 		MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(986954), MsgBoxStyle.Exclamation, Nothing)

@@ -101,9 +101,9 @@ Partial Public Class frmNewLookTimesheet_API
         Dim PrintForm As New DataLibrary.PrintOptionsForm(StringTable.StringTable.GetMessageText(987228), CStr(LookupByIndex(225988)), sHeading, pdata, New ObsaTo.Core.CustomisedAward(), True, False, StringTable.StringTable.GetMessageText(224146), dataForm, sData, False, "", True, False, False, summaryData, "", False)
         ' The department print handler is attached only while the modal dialog is open and is
         ' removed with the same handler afterwards.
-        ShowToolbarAction(PrintForm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(_comodMain.RosterPrintDepartments))
+        ShowToolbarAction(PrintForm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(AddressOf _comodMain.RosterPrintDepartments))
         Call ShowDialogWithOwner(PrintForm, Me)
-        HideToolbarAction(PrintForm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(_comodMain.RosterPrintDepartments))
+        HideToolbarAction(PrintForm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(AddressOf _comodMain.RosterPrintDepartments))
 
     End Sub
 
@@ -308,6 +308,18 @@ Partial Public Class frmNewLookTimesheet_API
         End Using
 
     End Sub
+
+    Friend Shared Sub SetControlCursor(ByVal control As Object, ByVal cursor As Object)
+        DirectCast(control, Control).Cursor = DirectCast(cursor, Cursor)
+    End Sub
+
+    Friend Shared Function GetHandCursor() As Cursor
+        Return Global.AppSettings.ControlHelpers.GetHandCursor()
+    End Function
+
+    Friend Shared Function GetDefaultCursor() As Cursor
+        Return Cursors.Default
+    End Function
 
 End Class
 

@@ -33,7 +33,7 @@ Partial Public Class frmNewLookTimesheet_API
             ' Refresh calls stay blocked while the day is loaded, set up and filtered, and are
             ' released only at the end.
             BlockRefreshCalls(Me._timesheetSource)
-            Me._timesheetSource.LoadTimesheetDay(Me._isEditable, Me.SelectedDate, Me._originalTimesheet, Me._timesheet, Me._firstDay, Me._lastDay, tabsShifts_Deselected)
+            Me._timesheetSource.ProcessShownDay(Me._isEditable, Me.SelectedDate, Me._originalTimesheet, Me._timesheet, Me._firstDay, Me._lastDay, tabsShifts_Deselected)
             SetEditorState(Me._timesheetSource, Me.nckFlipTimes.Checked)
             AssignParentForm(Me._timesheetSource, Me)
 

@@ -131,7 +131,7 @@ Partial Public Class frmNewLookTimesheet_API
                     ' confirmed already.
                     markConfirmed = Not _timesheetSource.IsDayConfirmed(GetSelectedIndex(GetScrDays(Me)))
 
-                    If Not _timesheetSource.SaveChanges(markConfirmed, False, _originalTimesheet, _timesheet) Then
+                    If Not _timesheetSource.TryConfirmDay(markConfirmed, False, _originalTimesheet, _timesheet) Then
 
                         NotifyParentForm(True, False)
 

@@ -209,5 +209,49 @@ Partial Public Class frmNewLookTimesheet_API
     Friend Shared Function GetRowCount(ByVal target As Object) As Integer
         Return DirectCast(target, DataGridView).RowCount
     End Function
+
+    Friend Shared Function GetSelectedIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex
+    End Function
+
+    Friend Shared Sub SetSelectedIndex(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex = value
+    End Sub
+
+    Friend Shared Function CheckIsAdmin(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function CompareTextValues(ByVal left As Object, ByVal right As Object, Optional ByVal textCompare As Boolean = False) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetDayAtDate(ByVal days As Object, ByVal day As Date) As Object
+        Return DirectCast(days, ObsaTo.Core.Timesheet.DayList)(day)
+    End Function
+
+    Friend Shared Function GetRebrandMagentaColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_MAGENTA
+    End Function
+
+    Friend Shared Function ConvertStaffListForPrinting(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Shared Function LoadFortnightlyTimesheet(ByVal garviDex As Object, ByVal startDate As Date, ByVal endDate As Date) As Boolean
+        Return Global.WelroDex._comodMain.FortnightlyTimesheetFromDates(DirectCast(garviDex, Global.WelroDex.clGarviDexSettings), startDate, endDate)
+    End Function
+
+    Friend Shared Function IsRebrandDarkMode() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
 End Class
 End Namespace

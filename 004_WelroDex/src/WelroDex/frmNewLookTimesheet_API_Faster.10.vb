@@ -257,7 +257,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 
                     ' This path has no save fallback: if submission fails, only the NeedsClose at
                     ' the end of the method is raised.
-                    If PayrollExport.PayrollExporter.PrepareAndSubmitTimesheet(Me, submitParallel, garviDex, glob.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, _startDate, Nothing, storedOriginal, storedTimesheet, _payDetails, _originalPayDetails, True, False, True) Then
+                    If PayrollExport.PayrollExporter.ProcessSubmitted(Me, submitParallel, garviDex, glob.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, _startDate, Nothing, storedOriginal, storedTimesheet, _payDetails, _originalPayDetails, True, False, True) Then
                         RaiseEvent NeedsClose()
                     End If
                 End If
@@ -384,7 +384,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
                     ' If submission fails, the timesheet and staff are saved instead, so the
                     ' confirmed days and allocated pay minutes are kept. The form is asked to
                     ' close either way.
-                    If PayrollExport.PayrollExporter.PrepareAndSubmitTimesheet(Me, submitParallel, garviDex, glob.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, _startDate, Nothing, _originalTimesheet, submitTimesheet, _payDetails, _originalPayDetails, False, False, False) Then
+                    If PayrollExport.PayrollExporter.ProcessSubmitted(Me, submitParallel, garviDex, glob.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, _startDate, Nothing, _originalTimesheet, submitTimesheet, _payDetails, _originalPayDetails, False, False, False) Then
                         RaiseEvent NeedsClose()
                     Else
                         PayrollExport.PayrollExporter.SaveTimesheetAndStaff(Me, garviDex, _startDate, Nothing, _originalTimesheet, submitTimesheet, False, False, False, False)

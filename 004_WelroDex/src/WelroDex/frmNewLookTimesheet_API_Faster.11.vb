@@ -208,7 +208,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 
             ' The result of this call is not checked; the message and the close request follow
             ' either way.
-            PayrollExport.PayrollExporter.OK2SendTimesheet(Me, False, _comodFiles.GarviDex, _comodFiles.GlobalSettings.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, dteStartDate, Nothing, _originalTimesheet, re, _payDetails, _originalPayDetails, False, True, True)
+            PayrollExport.PayrollExporter.ProcessSubmitted(Me, False, _comodFiles.GarviDex, _comodFiles.GlobalSettings.MYOB, False, _comodFiles.GarviDex.Sites(0).FullSiteName, Cloud.Session.modSession.Username, dteStartDate, Nothing, _originalTimesheet, re, _payDetails, _originalPayDetails, False, True, True)
 
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(986954), MsgBoxStyle.Exclamation, Nothing)
 
@@ -231,14 +231,14 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         _comodSerialise.ReadLocOpts(Me, "", "")
         ' The checkbox value replaces the stored option and is saved before the early exit, so it
         ' is kept even when there is no source.
-        _comodFiles.LocOpts.Time.FlipClockTimes = chbSwitchClockTimes.Checked
+        _comodFiles.LocOpts.Time.FlipClockTimes = nckFlipTimes.Checked
 
         SaveLocalOptions(Me)
 
         If _timesheetSource Is Nothing Then
             Exit Sub
         End If
-        ApplyEditState(_timesheetSource, chbSwitchClockTimes.Checked)
+        ApplyEditState(_timesheetSource, nckFlipTimes.Checked)
 
     End Sub
 

@@ -148,7 +148,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
     Private Sub HandleShowAllStaff(sender As Object, e As EventArgs)
 
         If Not Me._timesheetSource Is Nothing Then
-            If nraShowAllStaff.Checked Then
+            If nraShowAll.Checked Then
                 ApplyEditorOption(Me._timesheetSource, frmEndOfDay_API.enumOptions.SHOW_ALL_STAFF)
             End If
         End If

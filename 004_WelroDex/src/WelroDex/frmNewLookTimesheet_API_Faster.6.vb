@@ -54,7 +54,7 @@ Namespace WelroDex
                         ' The selected day's button is marked Confirmed only when that day has no
                         ' editor flag and the save succeeds.
                         Dim keepDayState As Boolean = Not HasEditorFlag(_timesheetSource, GetSelectedIndex(GetScreenDays(Me)))
-                        If Not _timesheetSource.SaveChanges(keepDayState, False, _originalTimesheet, _timesheet) Then
+                        If Not _timesheetSource.TryConfirmDay(keepDayState, False, _originalTimesheet, _timesheet) Then
                             ShowParentOptions(True, False)
                             UpdateDepartmentSelection(False, False)
                             Exit Sub

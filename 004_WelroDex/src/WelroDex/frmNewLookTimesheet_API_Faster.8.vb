@@ -117,7 +117,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
     End Sub
 
     Private Sub AddGridRows(ByVal collated As List(Of CollatedTimesheetRow))
-        Dim rolesCountedInRowTotal As List(Of String) = GetRolesCountedInWorkedHours(_timesheet.PayGroups, _comodFiles.UserSettings.Allowances, False, True)
+        Dim rolesCountedInRowTotal As List(Of String) = PayGroupUtilsv2_0.modAPIPayGroupv2_0.GetRolesCountedInWorkedHours(_timesheet.PayGroups, _comodFiles.UserSettings.Allowances, False, True)
 
         For i As Integer = 0 To collated.Count - 1
             ' Staff that ShowOnTimesheet rejects get no row at all.
@@ -234,7 +234,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
             End If
         Next
 
-        Dim canAddRow As Boolean = IsInDepartment(staffMem, modSession.Username, _departments, _comodFiles.UserSettings.Departments)
+        Dim canAddRow As Boolean = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.IsInDepartment(staffMem, modSession.Username, _departments, _comodFiles.UserSettings.Departments)
         ' An empty department list shows every staff member.
         If _departments.Count = 0 OrElse canAddRow Then
             ' A row is shown only if some column has a non-zero value, unless empty rows are not
@@ -261,6 +261,24 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         Return retCol.Index
     End Function
 
+
+    ''' <summary>
+    ''' Orders collated rows by the staff member's name as the site shows it, looked up by staff
+    ''' code in the current staff list (FullNameFromCode gives "+" and the code for one not in it).
+    ''' </summary>
+    Private NotInheritable Class StaffNameComparer
+        Public Shared ReadOnly [Default] As New StaffNameComparer
+
+        Public Function Compare(ByVal x As CollatedTimesheetRow, ByVal y As CollatedTimesheetRow) As Integer
+            Return String.Compare(StaffNameFor(x), StaffNameFor(y), StringComparison.CurrentCultureIgnoreCase)
+        End Function
+
+        Private Shared Function StaffNameFor(ByVal row As CollatedTimesheetRow) As String
+            Dim staff As clStaff = App.RosterHelpers.CurrentStaff
+            If staff Is Nothing Then Return row.StaffCode
+            Return staff.FullNameFromCode(row.StaffCode, False, _comodFiles.LocOpts.ShowSurnameLast, True)
+        End Function
+    End Class
 
 End Class
 End Namespace

@@ -14,7 +14,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
     Private _endDate As Date
     Private _anchorDate As Date
 
-    Private _timesheetSource As TimesheetEditing.EndOfDayTimesheetForm
+    Private _timesheetSource As EndOfDayView.EndOfDayTimesheetForm
 
     Private _isReadOnly As Boolean
 
@@ -297,5 +297,86 @@ Partial Public Class frmNewLookTimesheet_API_Faster
     Friend Shared Function GetColumnIndex(ByVal target As Object) As Integer
         Return DirectCast(target, DataGridViewCellMouseEventArgs).ColumnIndex
     End Function
+
+    Friend Shared Function GetSelectedIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex
+    End Function
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function GetBrandBackColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+    End Function
+
+    Friend Shared Function GetBrandForeColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+    End Function
+
+    Friend Shared Function GetBrandMagenta() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_MAGENTA
+    End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetDayEntry(ByVal days As Object, ByVal day As Date) As Object
+        Return DirectCast(days, ObsaTo.Core.Timesheet.DayList)(day)
+    End Function
+
+    Friend Shared Function GetDefaultCursor() As Cursor
+        Return Cursors.Default
+    End Function
+
+    Friend Shared Function IsAdministrator(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Function ConcatenateObjects(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.RosterPrinting2.RosterPrintHelper.ConcatObjects(first, second)
+    End Function
+
+    Friend Shared Function ConvertClockTimesForRange(ByVal clockTimes As Object, ByVal fromDate As Date, ByVal toDate As Date) As Object
+        Return Global.WelroDex.ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(DirectCast(clockTimes, ObsaTo.Core.ClockTimes), fromDate, toDate)
+    End Function
+
+    Friend Shared Function ConvertStaffListForPrinting(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Shared Function GetEntryCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function JoinThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.App.RosterHelpers.ConcatThreeStrings(first, second, third)
+    End Function
+
+    Friend Shared Sub SaveLocalOptions(ByVal form As Object)
+        Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
+    End Sub
+
+    Friend Shared Function ShowDialogOn(ByVal form As Object, ByVal owner As Object) As DialogResult
+        Return DirectCast(form, Form).ShowDialog(DirectCast(owner, IWin32Window))
+    End Function
+
+    Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
+
+    Friend Shared Function IsSystemEngineerCheck(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Sub SetChanged(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, EndOfDayView.EndOfDayTimesheetForm).Changed = value
+    End Sub
 End Class
 End Namespace

@@ -98,17 +98,17 @@ Partial Public Class frmNewLookTimesheet_API
 				End If
 
 				' ClockTimes holds days 0 to 6. ClockTimes2 holds days 7 to 13 and stays Nothing
-				' unless WeekCalendar is true.
+				' unless the timesheet is fortnightly.
 				ClockTimes = ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(tc, Me.StartDate, Me.StartDate.AddDays(6))
-				If _comodFiles.GarviDex.WeekCalendar(Me.StartDate, Me.EndDate) Then
+				If _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, Me.StartDate, Me.EndDate) Then
 					ClockTimes2 = ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(tc, Me.StartDate.AddDays(7), Me.StartDate.AddDays(13))
 				End If
 
-				' ptg is the single day at offset 7, or 14 with WeekCalendar, which is the day
+				' ptg is the single day at offset 7, or 14 when fortnightly, which is the day
 				' straight after the days held in ClockTimes and ClockTimes2. Days(0) expects the
 				' conversion to return at least one day.
 				Dim dayOffset As Integer
-				If Not _comodFiles.GarviDex.WeekCalendar(Me.StartDate, Me.EndDate) Then
+				If Not _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, Me.StartDate, Me.EndDate) Then
 					dayOffset = 7
 				Else
 					dayOffset = 14
@@ -127,7 +127,7 @@ Partial Public Class frmNewLookTimesheet_API
 					ptc = ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(externalClockTimes, Me.StartDate, Me.StartDate.AddDays(6))
 					ClockTimes = MergeClockTimes(Global.App.RosterHelpers.CurrentStaff, ClockTimes, ptc)
 
-					If _comodFiles.GarviDex.WeekCalendar(Me.StartDate, Me.EndDate) Then
+					If _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, Me.StartDate, Me.EndDate) Then
 						Dim ptc2 As clClockTimes
 						ptc2 = ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(externalClockTimes, Me.StartDate.AddDays(7), Me.StartDate.AddDays(13))
 						ClockTimes2 = MergeClockTimes(Global.App.RosterHelpers.CurrentStaff, ClockTimes2, ptc2)
@@ -149,13 +149,13 @@ Partial Public Class frmNewLookTimesheet_API
 
 				Dim errorMessage As String = ""
 				Dim EightFourWeekTimesheet As AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS
-				EightFourWeekTimesheet = TimesheetUtilsv2_0.modAPITimesheetv2_0.GetEightWeekOrFourWeekOr2WeekBaseTS_NEW(_comodMain.BridaToAPIv2_0, Me.StartDate, Me.EndDate, False, _comodFiles.GarviDex.ThisLocationIsPayrollBureau, Cloud.Session.Username, Not _comodFiles.GarviDex.WeekCalendar(Me.StartDate, Me.EndDate), paygroup, errorMessage, "")
+				EightFourWeekTimesheet = TimesheetUtilsv2_0.modAPITimesheetv2_0.GetEightWeekOrFourWeekOr2WeekBaseTS_NEW(_comodMain.BridaToAPIv2_0, Me.StartDate, Me.EndDate, False, _comodFiles.GarviDex.ThisLocationIsPayrollBureau, Cloud.Session.Username, Not _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, Me.StartDate, Me.EndDate), paygroup, errorMessage, "")
 
 				Dim ts As New AwardUtilsv2_0.modAPIAwardv2_0.Interpreter(tt)
 
 				Dim ca As ObsaTo.Core.CustomisedAward
 				ca = UseCustomisedAward(Me._timesheet, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
-				ts.AllocateAllPaidShiftsToPayMinutes(Me, Cloud.Session.Username, _comodFiles.StaffAPI, Me.StartDate, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), openedTimesheet, readRoster, EightFourWeekTimesheet, False, Not _comodFiles.GarviDex.WeekCalendar(Me.StartDate, Me.EndDate), ca, False, Me._isReadOnly, True)
+				ts.AllocateAllPaidShiftsToPayMinutes(Me, Cloud.Session.Username, _comodFiles.StaffAPI, Me.StartDate, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), openedTimesheet, readRoster, EightFourWeekTimesheet, False, Not _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, Me.StartDate, Me.EndDate), ca, False, Me._isReadOnly, True)
 
 			End Using
 		End If
@@ -227,7 +227,7 @@ Partial Public Class frmNewLookTimesheet_API
 		For i = 0 To _comodFiles.StaffAPI.Items.Count - 1
 			Dim sli As ObsaTo.Core.StaffListItem = _comodFiles.StaffAPI.Items(i)
 			If IsStaffTerminatedBefore(sli, GetTimesheetStartDate(Me._timesheet)) Then Continue For
-			Dim staffCode As String = sli.StaffCode
+			Dim staffCode As String = sli.Code
 			If Not rows.ContainsKey(staffCode) Then
 				Dim staffRow As New CollatedTimesheetRow(Nothing)
 				staffRow.StaffCode = staffCode

@@ -61,7 +61,7 @@ Partial Class frmNewLookViewTimesheetCal
         Me.pnlStep1.SuspendLayout()
         Me.pnlStep2.SuspendLayout()
         Me.pnlStep3.SuspendLayout()
-        Me._tbc2Weeks.SuspendLayout()
+        Me.tbc2Weeks.SuspendLayout()
         Me.pnlStep0.SuspendLayout()
         Me.pnlDetail.SuspendLayout()
         Me.optDateRange.SuspendLayout()
@@ -132,7 +132,7 @@ Partial Class frmNewLookViewTimesheetCal
         '
         '_tbc2Weeks
         '
-        Me._tbc2Weeks.Size = New System.Drawing.Size(243, 0)
+        Me.tbc2Weeks.Size = New System.Drawing.Size(243, 0)
         '
         'tabWeek1
         '
@@ -198,7 +198,7 @@ Partial Class frmNewLookViewTimesheetCal
         '
         '_TabPage3
         '
-        Me._TabPage3.Size = New System.Drawing.Size(226, 0)
+        Me.TabPage3.Size = New System.Drawing.Size(226, 0)
         '
         'btnAwardCompare
         '
@@ -926,7 +926,7 @@ Partial Class frmNewLookViewTimesheetCal
         Me.pnlStep1.ResumeLayout(False)
         Me.pnlStep2.ResumeLayout(False)
         Me.pnlStep3.ResumeLayout(False)
-        Me._tbc2Weeks.ResumeLayout(False)
+        Me.tbc2Weeks.ResumeLayout(False)
         Me.pnlStep0.ResumeLayout(False)
         Me.pnlDetail.ResumeLayout(False)
         Me.pnlDetail.PerformLayout()

@@ -256,7 +256,7 @@ Partial Public Class frmNewLookViewTimesheetCal
 
         ' The two-week grid copies its settings to the same breakdown grid as the one-week grid
         ' above.
-        grdOriginal = _grd2Weeks
+        grdOriginal = grd2Weeks
         ngrdReplacement = CType(GetBreakdownGrid(Me), NewDataGridView)
         AppSettings.ControlHelpers.CopyDataGridViewSettings(grdOriginal, ngrdReplacement, True)
         SetBreakdownGrid(Me, ngrdReplacement)

@@ -120,8 +120,8 @@ Partial Public Class frmNewLookViewTimesheetCal
 
             ' Identify whether to show a 1 or 2 week TimeSheet range
             With Me
-                .tbcUse = If(_comodFiles.GarviDex.FortnightlyTimesheet, ._tbc2Weeks, ._tbc1Week)
-                .grdUse = If(_comodFiles.GarviDex.FortnightlyTimesheet, ._grd2Weeks, .OneWeekGrid)
+                .tbcUse = If(_comodFiles.GarviDex.FortnightlyTimesheet, .tbc2Weeks, .OneWeekTabs)
+                .grdUse = If(_comodFiles.GarviDex.FortnightlyTimesheet, .grd2Weeks, .OneWeekGrid)
             End With
         Else
             msFullSiteName = _comodFiles.GarviDex.GetFullSiteName(msSiteName)

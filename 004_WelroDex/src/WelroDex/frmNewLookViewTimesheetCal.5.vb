@@ -56,9 +56,9 @@ Partial Public Class frmNewLookViewTimesheetCal
             If mDay Is Nothing Then
                 mlblPaid(a).Text = ""
             Else
-                ' PaidDisplay is divided by 60 before display. For example, 450 gives 7.50. A zero
+                ' The paid minutes are divided by 60 before display. For example, 450 gives 7.50. A zero
                 ' result leaves the label blank instead of showing 0.00.
-                paid = mDay.PaidDisplay / 60
+                paid = mDay.TotalMinutes / 60
                 If paid <> 0 Then
                     mlblPaid(a).Text = Format(paid, "0.00")
                 Else

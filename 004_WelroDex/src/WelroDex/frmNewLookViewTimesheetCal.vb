@@ -356,7 +356,7 @@ Partial Public Class frmNewLookViewTimesheetCal
     End Sub
 
     Friend Shared Sub SetWeeks2Grid(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, frmNewLookViewTimesheetCal)._grd2Weeks = DirectCast(value, DataGridView)
+        DirectCast(target, frmNewLookViewTimesheetCal).grd2Weeks = DirectCast(value, DataGridView)
     End Sub
 
     Friend Shared Function GetPayPeriodRadio(ByVal target As Object) As Object
@@ -366,5 +366,9 @@ Partial Public Class frmNewLookViewTimesheetCal
     Friend Shared Function GetSelectedIndex(ByVal target As Object) As Integer
         Return Global.WelroDex.frmNewLookMain.GetSelectedIndex(target)
     End Function
+
+    Friend Shared Sub SetBoundsRect(ByVal target As Object, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
+        DirectCast(target, Control).SetBounds(x, y, width, height)
+    End Sub
 End Class
 End Namespace

@@ -8,7 +8,7 @@ Partial Public Class frmOnboardingConfig
     Public WithEvents txtUserPromptOptionList As System.Windows.Forms.TextBox
     Public WithEvents Label28 As System.Windows.Forms.Label
     Public WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
-    Public WithEvents _pnlAttachments As System.Windows.Forms.Panel
+    Public WithEvents pnlAttachments As System.Windows.Forms.Panel
     Public WithEvents btnAddAttachment As System.Windows.Forms.Button
     Public WithEvents Label29 As System.Windows.Forms.Label
     Public WithEvents Panel5 As System.Windows.Forms.Panel

@@ -41,7 +41,7 @@ Partial Public Class frmOnboardingConfig
     End Sub
 
     Private Sub OnTaxDetailsCheckedChanged(sender As Object, e As EventArgs) Handles chkCollectTaxDetails.CheckedChanged
-        Me.GroupBoxTaxDetails.Enabled = chkCollectTaxDetails.Checked
+        Me.pnlTaxDetails.Enabled = chkCollectTaxDetails.Checked
     End Sub
 
     Private Sub StartRefreshTimer(sender As Object, e As EventArgs)
@@ -86,9 +86,9 @@ Partial Public Class frmOnboardingConfig
 
         ' One message is added when neither employer contact check passes, so at least one contact
         ' must be in use.
-        If Not chkEmpContact1(False) AndAlso Not chkEmpContact2(False) Then ErrorMessages.Add(RM.GetString("validator_label_EmpContact"))
+        If Not chkContact1(False) AndAlso Not chkContact2(False) Then ErrorMessages.Add(RM.GetString("validator_label_EmpContact"))
 
-        If chkEmpContact1(False) Then
+        If chkContact1(False) Then
 
             If txtEmpContact1Name.Text = String.Empty Then ErrorMessages.Add(RM.GetString("validator_label_txtEmpContact1Name"))
             ' A contact needs at least one of email, mobile or phone; the message key names only
@@ -100,7 +100,7 @@ Partial Public Class frmOnboardingConfig
 
         End If
 
-        If chkEmpContact2(False) Then
+        If chkContact2(False) Then
 
             If txtEmpContact2Name.Text = String.Empty Then ErrorMessages.Add(RM.GetString("validator_label_txtEmpContact2Name"))
             If txtEmpContact2Email.Text = String.Empty AndAlso txtEmpContact2Mobile.Text = String.Empty AndAlso txtEmpContact2PhNumber.Text = String.Empty Then ErrorMessages.Add(RM.GetString("validator_label_empContact2Email"))
@@ -118,7 +118,7 @@ Partial Public Class frmOnboardingConfig
 
         End If
         ' The email receipt address is required whatever the checkboxes say.
-        If Me.txtEmailReceipt.Text = String.Empty Then ErrorMessages.Add(RM.GetString("validator_label_txtEmailReceipt"))
+        If Me.txtReplyTo.Text = String.Empty Then ErrorMessages.Add(RM.GetString("validator_label_txtEmailReceipt"))
 
         ' All problems are gathered first and shown in one dialog, and nothing is saved.
         If ErrorMessages.Count > 0 Then

@@ -35,7 +35,7 @@ Partial Public Class frmOnboardingConfig
         For Each sSectionID As String In ClientPrompts.SectionIDS()
             ' Numbering restarts at 1 for each section.
             iSelectedPromptCount = 1
-            oSection = ClientPrompts.GetUserPromptSection(sSectionID)
+            oSection = ClientPrompts.Item(sSectionID)
             If oSection IsNot Nothing Then
                 bSectionEnabled = oSection.SectionEnabled
                 iSectionColumns = oSection.SectionColumns
@@ -44,7 +44,7 @@ Partial Public Class frmOnboardingConfig
                 ' creates a node for it; that row is removed afterwards.
                 If oSection.UserPrompts.Count = 0 Then
                     Dim drNew As DataRow = dt.NewRow
-                    drNew(StringResources2.StringTable.GetMessageText(456128)) = oSection.SectionName
+                    drNew(StringResources2.StringTable.GetMessageText(456128)) = oSection.SectionText
                     drNew(StringResources2.StringTable.GetMessageText(456354)) = oSection.SectionId
                     drNew(StringResources2.StringTable.GetMessageText(456264)) = iSectionColumns
                     drNew(StringResources2.StringTable.GetMessageText(456146)) = bSectionEnabled
@@ -56,40 +56,40 @@ Partial Public Class frmOnboardingConfig
                         Continue For
                     End If
                     Dim drNew2 As DataRow = dt.NewRow
-                    drNew2(StringResources2.StringTable.GetMessageText(456128)) = oSection.SectionName
+                    drNew2(StringResources2.StringTable.GetMessageText(456128)) = oSection.SectionText
                     drNew2(StringResources2.StringTable.GetMessageText(456354)) = oSection.SectionId
                     drNew2(StringResources2.StringTable.GetMessageText(456264)) = iSectionColumns
                     drNew2(StringResources2.StringTable.GetMessageText(456146)) = bSectionEnabled
                     drNew2(StringResources2.StringTable.GetMessageText(243138)) = p.PromptEnabled
                     drNew2(StringResources2.StringTable.GetMessageText(456178)) = iSelectedPromptCount
                     drNew2(StringResources2.StringTable.GetMessageText(456198)) = p.Prompt
-                    drNew2(StringResources2.StringTable.GetMessageText(456214)) = p.FieldType
+                    drNew2(StringResources2.StringTable.GetMessageText(456214)) = p.PromptType
                     drNew2(StringResources2.StringTable.GetMessageText(456238)) = p.InputLength
                     ' With no options, the cell stays DBNull.
-                    If p.Options IsNot Nothing Then
-                        drNew2(StringResources2.StringTable.GetMessageText(456302)) = p.Options.Replace(StringResources2.StringTable.GetMessageText(12150), StringResources2.StringTable.GetMessageText(4824))
+                    If p.OptionList IsNot Nothing Then
+                        drNew2(StringResources2.StringTable.GetMessageText(456302)) = p.OptionList.Replace(StringResources2.StringTable.GetMessageText(12150), StringResources2.StringTable.GetMessageText(4824))
                     End If
                     drNew2(StringResources2.StringTable.GetMessageText(456326)) = oSection.SectionOrder
                     drNew2(StringResources2.StringTable.GetMessageText(456376)) = p.PromptID
                     ' This writes the number back into the caller's prompt object. Skipped Nothing
                     ' prompts use up no number.
-                    p.SectionPromptNumber = iSelectedPromptCount
+                    p.PromptSequence = iSelectedPromptCount
                     iSelectedPromptCount += 1
                     dt.Rows.Add(drNew2)
                 Next
             End If
         Next
 
-        Me.grdPrompts.DataSource = Nothing
+        Me.grdCustomQuestions.DataSource = Nothing
         If dt.Rows.Count > 0 Then
             ' CopyToDataTable throws when there are no rows, so the sort is skipped for an empty
             ' table.
             dt = dt.Select("", StringResources2.StringTable.GetMessageText(456396)).CopyToDataTable()
         End If
 
-        u.LoadC1FromDataSource(Me, Me.grdPrompts, dt, True, False)
+        u.LoadC1FromDataSource(Me, Me.grdCustomQuestions, dt, True, False)
 
-        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Me.grdPrompts
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Me.grdCustomQuestions
         ' Redraw is switched back on once grouping and sizing are done.
         g.Redraw = False
         ' Clear earlier subtotals so reloading does not stack extra node rows.

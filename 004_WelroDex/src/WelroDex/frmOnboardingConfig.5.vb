@@ -23,7 +23,7 @@ Partial Public Class frmOnboardingConfig
 
                 .ClientPrompts = _promptSections
 
-                .OnBoardingSiteCode = ThisSiteNameContextToSite()
+                .SiteCode = ThisSiteNameContextToSite()
 
                 .SiteName = _comodFiles.GarviDex.GetFullSiteName(ThisSiteNameContextToSite())
 
@@ -40,11 +40,11 @@ Partial Public Class frmOnboardingConfig
 
                 .Centralised_Payroll_Contact.ContactMobile = Me.txtPayrollContact_Mobile.Text
 
-                .Centralised_Payroll_Contact.ContactPhoneNumber = Me.txtCentralisedContactPhoneNumber.Text
+                .Centralised_Payroll_Contact.ContactPhoneNumber = Me.txtPayrollContact_PhNumber.Text
 
                 .Centralised_Payroll_Contact.Contactname = Me.txtCentralisedContact_Name.Text
 
-                .SendPayrollOnoboardedInformation = Me.chkSendPayrollOnoboardedInformation.Checked
+                .SendPayrollNotificationEmail = Me.chkSendPayrollOnoboardedInformation.Checked
 
                 .ReplyToEmail = Me.txtReplyTo.Text
 
@@ -82,7 +82,7 @@ Partial Public Class frmOnboardingConfig
 
                 End If
 
-                .Collect_TaxDeclaration = Me.chkCollectTaxDetails.Checked
+                .Collect_TaxDetails = Me.chkCollectTaxDetails.Checked
 
                 ' Any state other than the first two buttons, including none checked, saves
                 ' PrintAndBringIn.
@@ -100,11 +100,11 @@ Partial Public Class frmOnboardingConfig
 
                 End If
 
-                .Collect_super = Me.chkCollectSuperInfo.Checked
+                .Collect_SuperDetails = Me.chkCollectSuperInfo.Checked
 
                 ' There is no Else here, so if no super button is checked, ATOSuperFormAction
                 ' keeps its previous value.
-                If Me.rdNOATOSuperForm.Checked Then
+                If Me.rdNoSuperForm.Checked Then
 
                     .ATOSuperFormAction = Staff_OnBoarding.OnBoardingConfig.eATOFormActions.NoATOFormOffered
 
@@ -120,12 +120,12 @@ Partial Public Class frmOnboardingConfig
 
                 .Site_RecommendedSuperFundName_URL = Me.txtSuggestedSuperFundURL.Text
 
-                .Site_RecommendedSuperFundNumber = CStr(Me.cbo_Monitor_SuperFund.SelectedValue)
+                .Site_RecommendedSuperFundNumber = CStr(Me.cmbSuperFunds.SelectedValue)
 
-                .Collect_BankDetails = Me.chkCollectBanks.Checked
+                .Collect_BankDetails = Me.chkBankDetails.Checked
 
                 ' Set StaffOBA Options (The collect Fields)
-                .Collect_StaffEmail = Me.chkStaff_Email.Checked
+                .Collect_StaffEmail = Me._chkStaffEmail.Checked
 
                 .Collect_NOK = _chk_collectNOK(False)
 
@@ -137,9 +137,9 @@ Partial Public Class frmOnboardingConfig
 
                 .Collect_NOK_Name = Me.chkNokContactName.Checked
 
-                .Collect_StaffHomeNo = Me.chkStaffHomeNo.Checked
+                .Collect_StaffHomeNo = Me._chk_StaffHomeNumber.Checked
 
-                .Collect_StaffMobile = Me.chkStaffMobile.Checked
+                .Collect_StaffMobile = Me._chk_StaffMobile.Checked
 
                 .Collect_StaffAddress = Me._chkStaff_Address.Checked
 
@@ -186,11 +186,11 @@ Partial Public Class frmOnboardingConfig
 
                 Me.txtPayrollContact_Mobile.Text = .Centralised_Payroll_Contact.ContactMobile
 
-                Me.txtCentralisedContactPhoneNumber.Text = .Centralised_Payroll_Contact.ContactPhoneNumber
+                Me.txtPayrollContact_PhNumber.Text = .Centralised_Payroll_Contact.ContactPhoneNumber
 
                 Me.txtCentralisedContact_Name.Text = .Centralised_Payroll_Contact.Contactname
 
-                Me.chkSendPayrollOnoboardedInformation.Checked = .SendPayrollOnoboardedInformation
+                Me.chkSendPayrollOnoboardedInformation.Checked = .SendPayrollNotificationEmail
 
                 ' Loading writes this default back into ConfigObject, so the config is changed
                 ' even when only displaying.
@@ -254,7 +254,7 @@ Partial Public Class frmOnboardingConfig
             ' Tax Details
             With ConfigObject
 
-                Me.chkCollectTaxDetails.Checked = .Collect_TaxDeclaration
+                Me.chkCollectTaxDetails.Checked = .Collect_TaxDetails
 
                 ' The handler is called directly because setting Checked to its current value
                 ' raises no CheckedChanged. Dependent controls would then keep a stale state.
@@ -273,7 +273,7 @@ Partial Public Class frmOnboardingConfig
             ' Super Details
             With ConfigObject
 
-                Me.rdNOATOSuperForm.Checked = (.ATOSuperFormAction = Staff_OnBoarding.OnBoardingConfig.eATOFormActions.NoATOFormOffered)
+                Me.rdNoSuperForm.Checked = (.ATOSuperFormAction = Staff_OnBoarding.OnBoardingConfig.eATOFormActions.NoATOFormOffered)
 
                 Me.rdATOSuperManual.Checked = (.ATOSuperFormAction = Staff_OnBoarding.OnBoardingConfig.eATOFormActions.PrintAndBringIn)
 
@@ -281,9 +281,9 @@ Partial Public Class frmOnboardingConfig
 
                 Me.rdATOSupereCopy.Checked = (.ATOSuperFormAction = Staff_OnBoarding.OnBoardingConfig.eATOFormActions.UploadScannedForm)
 
-                Me.cbo_Monitor_SuperFund.SelectedValue = .Site_RecommendedSuperFundNumber
+                Me.cmbSuperFunds.SelectedValue = .Site_RecommendedSuperFundNumber
 
-                Me.chkCollectSuperInfo.Checked = .Collect_super
+                Me.chkCollectSuperInfo.Checked = .Collect_SuperDetails
 
                 ' This is called directly for the same reason as the tax handler: Checked may not
                 ' have changed.
@@ -294,9 +294,9 @@ Partial Public Class frmOnboardingConfig
             ' Set StaffOBA Options (The collect Fields)
             With ConfigObject
 
-                Me.chkCollectBanks.Checked = .Collect_BankDetails
+                Me.chkBankDetails.Checked = .Collect_BankDetails
 
-                Me.chkStaff_Email.Checked = .Collect_StaffEmail
+                Me._chkStaffEmail.Checked = .Collect_StaffEmail
 
                 _chk_collectNOK(False) = .Collect_NOK
 
@@ -308,9 +308,9 @@ Partial Public Class frmOnboardingConfig
 
                 Me.chkNokContactName.Checked = .Collect_NOK_Name
 
-                Me.chkStaffHomeNo.Checked = .Collect_StaffHomeNo
+                Me._chk_StaffHomeNumber.Checked = .Collect_StaffHomeNo
 
-                Me.chkStaffMobile.Checked = .Collect_StaffMobile
+                Me._chk_StaffMobile.Checked = .Collect_StaffMobile
 
                 Me._chkStaff_Address.Checked = .Collect_StaffAddress
 
@@ -328,7 +328,7 @@ Partial Public Class frmOnboardingConfig
 
             ' Leaves only the first row, so previously loaded question rows are removed before the
             ' grid is refilled.
-            Me.fgCustomQuestions.Rows.Count = 1
+            Me.grdCustomQuestions.Rows.Count = 1
 
             Me.chkCustomPrompts.Checked = ConfigObject.ClientPromptsEnabled
 
@@ -359,7 +359,7 @@ Partial Public Class frmOnboardingConfig
 
                     For Each PromptAttachment As SportalFileStore In .ListOfStandardEmailAttachments
 
-                        FileMaterialisedPath = PromptAttachment.GetFileToDisk(TempDir, PromptAttachment.FileName)
+                        FileMaterialisedPath = PromptAttachment.GetFileToDisk(TempDir, PromptAttachment.FileStoreFileName)
 
                         Me.ListOfOnboardingAttachmentsPaths.Add(FileMaterialisedPath)
 

@@ -99,15 +99,15 @@ Partial Public Class frmOnboardingConfig
 
         LoadCustomInputTypes()
         LoadSuperFunds()
-        txtReplyTo.Text = _comodFiles.Access.ForgotEmail
+        txtReplyTo.Text = _comodFiles.Access.EmailForgot
         LoadSiteConfig()
-        tabOnboarding.SelectedIndex = 0
+        c1TabControl.SelectedIndex = 0
         chkContact1.Select()
         ' For example, a 1000 pixel panel gives 700. A 200 pixel panel gives -100, so a 900 pixel
         ' form falls back to 270.
-        lngWidth = pnlSECharts.Width - 300
+        lngWidth = scEditor.Width - 300
         If lngWidth < 0 Then lngWidth = CInt(Me.Width * 0.3)
-        pnlSECharts.SplitterDistance = lngWidth
+        scEditor.SplitterDistance = lngWidth
         Me.Enabled = True
         ' Prompt buttons stay off even after the form is enabled again.
         pnlPromptButtons.Enabled = False
@@ -129,7 +129,7 @@ Partial Public Class frmOnboardingConfig
             ' Each colon is shown as a double quote.
             dic.Add(entry, _formatUtils.FormalCase(entry.ToString).Replace(":", Chr(34)))
         Next
-        With Me.cmb_CustomTypes
+        With Me.cmbPromptType
             ' Unbinding first lets the member names apply before the new list binds.
             .DataSource = Nothing
             .DisplayMember = "Value"

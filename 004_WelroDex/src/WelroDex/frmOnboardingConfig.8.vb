@@ -38,7 +38,7 @@ Partial Public Class frmOnboardingConfig
 
         chkSectionEnabled.Checked = CBool(currow("sEnabled"))
         cmbCustomPromptSections.SelectedItem = currow("Section")
-        NumericUpDown1.Value = CDec(currow("SectionSeq"))
+        numUD.Value = CDec(currow("SectionSeq"))
         txtPromptId.Text = CStr(currow("PromptID"))
         txtCustomPrompt.Text = CStr(currow("Reply"))
         cmbPromptType.SelectedItem = CType(CInt(currow("IType")), UserPrompt.eOnboardingInputTypes)
@@ -175,7 +175,7 @@ Partial Public Class frmOnboardingConfig
     Private Sub SyncReplyToText(sender As Object, e As EventArgs)
         ' A reply-to address that is already typed in is never overwritten.
         If txtReplyTo.Text = "" Then
-            txtReplyTo.Text = txtContact1Email.Text
+            txtReplyTo.Text = txtEmpContact1Email.Text
         End If
     End Sub
     Private Sub AddPromptSection(sender As Object, e As EventArgs) Handles btnNewSection.Click
@@ -185,7 +185,7 @@ Partial Public Class frmOnboardingConfig
         If newsec = "" Then Exit Sub
         ' "CANCEL" is the dialog's default reply, so leaving it, in any case, counts as a cancel.
         If newsec.ToUpper = "CANCEL".ToUpper Then Exit Sub
-        newsec = _formatUtils.ToFormalCase(newsec)
+        newsec = _formatUtils.FormalCase(newsec)
         replied = True
         ClearPromptFields(sender, e)
         ' The duplicate check uses the formal-cased name. The fields are already cleared even when
@@ -202,7 +202,7 @@ Partial Public Class frmOnboardingConfig
         pnlpromptbuttons.Enabled = True
         btnDeleteSection.Enabled = True
         chkSectionEnabled.Checked = True
-        NumericUpDown1.Value = 1
+        numUD.Value = 1
 
     End Sub
     Sub LoadSectionDropDown(Optional ByVal PreserveValue As String = "")

@@ -50,7 +50,7 @@ Partial Public Class frmOnboardingConfig
         End If
         ' The checkbox is copied onto the section chosen in the dropdown, so the flag stays with
         ' that section. The grid is then reloaded to show the change.
-        _promptSections(CStr(cmbCustomPromptSections.SelectedValue)).SectionEnabled = chkSectionEnabled.Checked
+        _promptSections.Item(CStr(cmbCustomPromptSections.SelectedValue)).SectionEnabled = chkSectionEnabled.Checked
         LoadPromptsGrid(_promptSections)
     End Sub
 
@@ -63,7 +63,7 @@ Partial Public Class frmOnboardingConfig
         ' NumericUpDown.Value is a Decimal, and CInt rounds half to even. A value of 3 stores 3,
         ' and a fractional 2.5 would store 2. The section keeps this whole column count, and the
         ' grid is rebuilt so it shows the new layout.
-        _promptSections(CStr(cmbCustomPromptSections.SelectedValue)).SectionColumns = CInt(numUD.Value)
+        _promptSections.Item(CStr(cmbCustomPromptSections.SelectedValue)).SectionColumns = CInt(numUD.Value)
         LoadPromptsGrid(_promptSections)
     End Sub
 

@@ -20,6 +20,15 @@ Partial Public Class frmOnboardingConfig
     Dim _promptSections As UserPromptSections
 
     Dim _ListOfEmailAddresses As List(Of String)
+    ''' <summary>
+    ''' Where the standard email attachments were written on this computer when the settings were
+    ''' loaded; saving uploads them again from here.
+    ''' </summary>
+    Dim ListOfOnboardingAttachmentsPaths As List(Of String)
+    ''' <summary>
+    ''' The program's resource strings, where the page's messages are looked up by key.
+    ''' </summary>
+    Private ReadOnly RM As Global.System.Resources.ResourceManager = My.Resources.ResourceManager
 
     ''' <summary>
     ''' A Boolean field starts as False, so a caller reading this after the form closes sees False

@@ -14,6 +14,7 @@ Partial Class frmOnboardingStaffManagement
         Me.pnlNonPayroll = New System.Windows.Forms.Panel()
         Me.chkNonPayrollStaff = New System.Windows.Forms.CheckBox()
         Me.chkDoNotSendToCentral = New System.Windows.Forms.CheckBox()
+        Me.chkCentralPayrollBureau = New System.Windows.Forms.CheckBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.cmbStatus = New System.Windows.Forms.ComboBox()
         Me.dteStart = New C1.Win.C1Input.C1DateEdit()
@@ -152,6 +153,7 @@ Partial Class frmOnboardingStaffManagement
         '
         Me.pnlNonPayroll.Controls.Add(Me.chkNonPayrollStaff)
         Me.pnlNonPayroll.Controls.Add(Me.chkDoNotSendToCentral)
+        Me.pnlNonPayroll.Controls.Add(Me.chkCentralPayrollBureau)
         Me.pnlNonPayroll.Location = New System.Drawing.Point(501, 241)
         Me.pnlNonPayroll.Name = StringTable.StringTable.GetMessageText(457566)
         Me.pnlNonPayroll.Size = New System.Drawing.Size(365, 94)
@@ -182,6 +184,19 @@ Partial Class frmOnboardingStaffManagement
         Me.chkDoNotSendToCentral.TabStop = False
         Me.chkDoNotSendToCentral.Text = StringTable.StringTable.GetMessageText(457720)
         Me.chkDoNotSendToCentral.UseVisualStyleBackColor = True
+        '
+        'chkCentralPayrollBureau
+        '
+        ' Shows, read-only, that payroll runs at a central bureau; the form sets it when shown.
+        Me.chkCentralPayrollBureau.AutoSize = True
+        Me.chkCentralPayrollBureau.AutoCheck = False
+        Me.chkCentralPayrollBureau.Location = New System.Drawing.Point(17, 74)
+        Me.chkCentralPayrollBureau.Name = "chkCentralPayrollBureau"
+        Me.chkCentralPayrollBureau.Size = New System.Drawing.Size(140, 17)
+        Me.chkCentralPayrollBureau.TabIndex = 81
+        Me.chkCentralPayrollBureau.TabStop = False
+        Me.chkCentralPayrollBureau.Text = "Central payroll bureau"
+        Me.chkCentralPayrollBureau.UseVisualStyleBackColor = True
         '
         'Label2
         '

@@ -57,7 +57,7 @@ Partial Public Class frmOnboardingStaffManagement
         LoadDropDowns()
         FocusHighlighter.RegisterControls(New Control() {txtDisplayName, txtMobile, txtPayrollCode, _txtEmail, txtFirstName, txtPinCode, _txtSurname, chkNonPayrollStaff, cmbGender, cboDepartment, cboPayGroup})
 
-        _onBoardingConfig = CheckOnBoardingConfig(modSportal.SiteCodeForSportal())
+        _onBoardingConfig = LoadOnBoardingConfig(modSportal.SiteCodeForSportal())
         ' Only a system engineer may edit the PIN.
         txtPinCode.ReadOnly = Not _comodFiles.Access.IsSystemEngineer
 
@@ -81,7 +81,7 @@ Partial Public Class frmOnboardingStaffManagement
 
         'Load Pay Groups
 
-        pg = _comodFiles.Groups.At(0) 'Consider the first pay group as the staff should be added in the first payrun start with only if we have one pay group move on
+        pg = _comodFiles.Groups.Current 'Consider the first pay group as the staff should be added in the first payrun start with only if we have one pay group move on
         cboPayGroup.Items.Clear()
         cboPayGroup.Items.Add(ResString.AddNewDepartment)
         For gs = 0 To pg.Groups.Count - 1
@@ -118,7 +118,7 @@ Partial Public Class frmOnboardingStaffManagement
         End If
 
         Dim oUtils As New Utils()
-        oUtils.LoadCombo(cmbStatus, GetType(StaffStatus))
+        oUtils.LoadCombo(cmbStatus, GetType(OnBoardingStaffInfo.eOnboardingStatus))
     End Sub
 
     Sub DoButtons(ByVal HaveRecord As Boolean, ByVal NewRecord As Boolean, ByVal HasTFN As Boolean, HasSFN As Boolean, ByVal ReadyForPayroll As Boolean)
@@ -146,7 +146,7 @@ Partial Public Class frmOnboardingStaffManagement
 
         chkNonPayrollStaff.Enabled = False
 
-        wb.Navigate(ResString.Blank)
+        PreviewBrowser.Navigate(ResString.Blank)
 
         Me.txtFirstName.Select()
 
@@ -190,7 +190,7 @@ Partial Public Class frmOnboardingStaffManagement
                     End If
 
                 Case T Is GetType(uctDate)
-                    DirectCast(c, uctDate).SetDate("")
+                    DirectCast(c, uctDate).Value = ""
 
                 Case T Is GetType(CheckBox)
                     DirectCast(c, CheckBox).Checked = False
@@ -232,7 +232,7 @@ Partial Public Class frmOnboardingStaffManagement
 
             CurrentOnboardEmployee = New OnBoardingStaffInfo()
 
-            CurrentOnboardEmployee.OnBoardPIN = GetNewPin()
+            CurrentOnboardEmployee.PinCode = GetNewPin()
             CurrentOnboardEmployee.Employee_Client_Prompts = New UserPromptSections()
 
             Success = False

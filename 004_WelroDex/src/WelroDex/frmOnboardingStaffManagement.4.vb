@@ -45,7 +45,7 @@ Partial Public Class frmOnboardingStaffManagement
                 txtPayrollCode.Text = .ExternalPayrollCode
                 txtDisplayName.Text = .DisplayName
                 txtMobile.Text = .MobileNumber
-                txtEmail.Text = .Email
+                txtEmail.Text = .EmployeeEmail
                 _txtFirstName.Text = .FirstName
                 _txtPinCode.Text = .PinCode
                 txtSurname.Text = .Surname
@@ -86,8 +86,8 @@ Partial Public Class frmOnboardingStaffManagement
 
             ' Review controls depend on the enum order: any status at or above Complete counts as
             ' finished.
-            DoButtons(True, True, CurrentOnboardEmployee.HasTFN, CurrentOnboardEmployee.HasSFN, CurrentOnboardEmployee.OnBoardingStatus >= OnBoardingStaffInfo.eOnboardingStatus.Complete)
-            pnlReview.Visible = CurrentOnboardEmployee.OnBoardingStatus >= OnBoardingStaffInfo.eOnboardingStatus.Complete
+            DoButtons(True, True, CurrentOnboardEmployee.HasTFN, CurrentOnboardEmployee.HasSFN, CurrentOnboardEmployee.OnBoardingStatus >= OnBoardingStaffInfo.eOnboardingStatus.Completed_By_Employee)
+            pnlReview.Visible = CurrentOnboardEmployee.OnBoardingStatus >= OnBoardingStaffInfo.eOnboardingStatus.Completed_By_Employee
             LoadCompletedInfo()
         Else
             With CurrentOnboardEmployee
@@ -95,7 +95,7 @@ Partial Public Class frmOnboardingStaffManagement
                 .ExternalPayrollCode = txtPayrollCode.Text
                 .DisplayName = txtDisplayName.Text
                 .MobileNumber = txtMobile.Text
-                .Email = txtEmail.Text
+                .EmployeeEmail = txtEmail.Text
                 .FirstName = _txtFirstName.Text
                 .PinCode = _txtPinCode.Text
                 .Surname = txtSurname.Text
@@ -195,9 +195,9 @@ Partial Public Class frmOnboardingStaffManagement
         ' Status is read after the form values are copied in, so it reflects the status combo.
         ' Prompt sections are replaced only for records still at New, so later saves keep the
         ' employee's prompts.
-        If CurrentOnboardEmployee.OnBoardingStatus = OnBoardingStaffInfo.eOnboardingStatus.[New] Then
+        If CurrentOnboardEmployee.OnBoardingStatus = OnBoardingStaffInfo.eOnboardingStatus.Pending Then
             If _onBoardingConfig.ClientPromptsEnabled Then
-                CurrentOnboardEmployee.Employee_Client_Prompts = _comodMain.Clone(_onBoardingConfig.ClientPromptsSubmitBothApplication)
+                CurrentOnboardEmployee.Employee_Client_Prompts = _comodMain.Clone(_onBoardingConfig.ClientPrompts)
             Else
                 CurrentOnboardEmployee.Employee_Client_Prompts = New UserPromptSections
             End If
@@ -218,7 +218,7 @@ Partial Public Class frmOnboardingStaffManagement
         ' Fields are cleared only after a successful save and its message. The form closes only
         ' when opened from staff edit, otherwise it stays open for the next entry.
         ResetFields(Me)
-        RaiseEvent InformationChanged(Me, True)
+        RaiseEvent InformationChanged()
         If EntryMode = eFormEntryMode.FromStaffEdit Then
             Me.Close()
         End If

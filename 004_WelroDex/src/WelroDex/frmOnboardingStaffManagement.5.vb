@@ -138,7 +138,7 @@ Partial Public Class frmOnboardingStaffManagement
                         If stfEntry.StartDateSet Then .StartDate = stfEntry.StartDate
                         .Surname = stfEntry.Surname
                         .NonPayrollStaff = stfEntry.IsNonPayrollEntry
-                        .StaffSiteCode = Cloud.Session.modSession.Username
+                        .SiteCode = Cloud.Session.modSession.Username
                     End With
                 Else
                     ' A declined import clears the whole form, including the email box, and
@@ -173,14 +173,14 @@ Partial Public Class frmOnboardingStaffManagement
         ' shown.
         If showChildForm Then
             _txtEmail.Text = EmailAddr
-            txtPIN.Text = CurrentStaffPin
+            txtPinCode.Text = CurrentStaffPin
         End If
 
     End Sub
 
     Private Sub OnEmailTextBoxChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        LoadStaffOnBoardingInfo(Trim(Me._txtEmail.Text), Me.txtPIN.Text)
+        LoadStaffOnBoardingInfo(Trim(Me._txtEmail.Text), Me.txtPinCode.Text)
 
     End Sub
 

@@ -96,9 +96,9 @@ Partial Public Class frmOnboardingStaffManagement
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Failed to Send", MsgBoxStyle.OkOnly, Nothing)
         Else
             CurrentOnboardEmployee.OnboardingStatus = Staff_OnBoarding.OnBoardingStaffInfo.eOnboardingStatus.Sent_To_Employee
-            CurrentOnboardEmployee.Email_MsgTxt = Dlg.EmailbodyUsed
-            CurrentOnboardEmployee.ResendAllowed = True
-            CurrentOnboardEmployee.SentOn = Now
+            CurrentOnboardEmployee.WelcomeEmailHTML = Dlg.EmailbodyUsed
+            CurrentOnboardEmployee.WelcomeEmailSent = True
+            CurrentOnboardEmployee.WelcomeEmailSentOn = Now
             ' Records the recipients from the preview's To field, which may differ from the
             ' address passed in.
             SetWelcomeEmailSentToEmail(CurrentOnboardEmployee, GetEmailToText(Dlg).Text)
@@ -151,7 +151,7 @@ Partial Public Class frmOnboardingStaffManagement
                 btnSaveSFN.Enabled = True
             End If
             btnSaveSFN.Enabled = True
-            btnSaveSFN.Visible = btnSaveSFN.Visible AndAlso _onBoardingConfig.ATOSFNFormaction = Staff_OnBoarding.OnBoardingConfig.eATOFormActions.UploadScannedForm
+            btnSaveSFN.Visible = btnSaveSFN.Visible AndAlso _onBoardingConfig.ATOSuperFormAction = Staff_OnBoarding.OnBoardingConfig.eATOFormActions.UploadScannedForm
 
             ' Relies on the status enum being ordered, so every status from Completed_By_Employee
             ' onward shows the button.

@@ -106,5 +106,9 @@ Partial Public Class frmOnboardingStaffManagement
     Friend Shared Sub SetWelcomeEmailSentToEmail(ByVal target As Object, ByVal value As Object)
         DirectCast(target, OnBoardingStaffInfo).WelcomeEmailSentToEmail = DirectCast(value, String)
     End Sub
+
+    Friend Shared Function GetSportalSiteCode() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
 End Class
 End Namespace

@@ -16,6 +16,14 @@ Partial Public Class frmOptAllowSettings
 #End Region
 
 #Region " Constructors "
+    ''' <summary>
+    ''' The site's optional allowance settings on their own, saved to the site's settings rather
+    ''' than handed back to a role screen.
+    ''' </summary>
+    Sub New()
+        InitializeComponent()
+    End Sub
+
     Sub New(ByVal currOptAllowances As APIIDList(Of OptAllowance))
 
         ' This call is required by the Windows Form Designer.

@@ -105,5 +105,25 @@ Partial Public Class frmPayroll_API
     Friend Shared Function GetSplitCount(ByVal target As Object) As Integer
         Return DirectCast(target, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Timesheet.Split)).Count
     End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function CompareStringValues(ByVal left As Object, ByVal right As Object, Optional ByVal textCompare As Boolean = False) As Integer
+        Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
+    End Function
+
+    Friend Shared Sub SetDataRowValue(ByVal row As Object, ByVal columnName As Object, ByVal value As Object)
+        DirectCast(row, DataRow)(CStr(columnName)) = value
+    End Sub
+
+    Friend Shared Function AddDataRow(ByVal rows As Object, ByVal values As Object) As Object
+        Return DirectCast(rows, DataRowCollection).Add(DirectCast(values, Object()))
+    End Function
+
+    Friend Shared Function ConcatenateStrings(ByVal values As Object) As Object
+        Return Global.WelroDex.frmSMSSend.ConcatStringArray(values)
+    End Function
 End Class
 End Namespace

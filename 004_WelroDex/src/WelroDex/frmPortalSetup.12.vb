@@ -13,6 +13,14 @@ Namespace WelroDex
 Partial Public Class frmPortalSetup
     Inherits Form
 
+    ''' <summary>
+    ''' A connection to the portal database named in the configuration, for the login and site
+    ''' link records below.
+    ''' </summary>
+    Friend Shared Function GetSqlConnection() As clsSqlConnection
+        Return New clsSqlConnection
+    End Function
+
     Partial Public Class clPortalLoginRec
 
         Public Sub DoAdd()
@@ -100,13 +108,13 @@ Partial Public Class frmPortalSetup
                 End If
 
                 'do some validation
-                If Not WlCustomerRec.Read(rdr("LinkedSiteCode")) Then
+                If Not WlCustomerRec.DoRead(rdr("LinkedSiteCode")) Then
                     Continue For
                 End If
 
                 LinkRec = New cls_SiteStaffLink
                 LinkRec.LinkedSiteCode = rdr("LinkedSiteCode")
-                LinkRec.LinkedStaffCode = rdr("LinkedStaffCode")
+                LinkRec.StaffCodeForSite = rdr("LinkedStaffCode")
                 SiteList.Add(LinkRec.LinkedSiteCode, LinkRec)
 
             Next

@@ -32,7 +32,7 @@ Partial Public Class frmPortalSetup
         Me.cmbFormatOfName.Items.Add(StringTable.StringTable.GetMessageText(25584))
         Me.cmbFormatOfName.Items.Add(StringTable.StringTable.GetMessageText(25480))
 
-        cmbCombo = Me.cmbTimezones
+        cmbCombo = Me.cmbTimzezones
         cmbCombo.Items.Clear()
         collTimeZoneInfos = TimeZoneInfo.GetSystemTimeZones()
         If collTimeZoneInfos IsNot Nothing Then
@@ -56,9 +56,9 @@ Partial Public Class frmPortalSetup
 
         ' Buttons appear only when Express or Advanced setup is chosen.
         If rdExpress.Checked Or Me.rdAdvanced.Checked Then
-            Me.pnlButtons.Visible = True
+            Me.pnlBtns.Visible = True
         Else
-            Me.pnlButtons.Visible = False
+            Me.pnlBtns.Visible = False
         End If
 
         _isLoaded = False

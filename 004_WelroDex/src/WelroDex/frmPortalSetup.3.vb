@@ -39,7 +39,7 @@ Partial Public Class frmPortalSetup
         ' again.
         rd_No_setup_Admin_now.Checked = True
 
-        chkEnableShiftSwap(False) = modSportal_SharedClasses.YNToBool(_customerSitesList.EnableShiftSwapForStaff)
+        chkStaffShiftSwapRequests(False) = modSportal_SharedClasses.YNToBool(_customerSitesList.EnableShiftSwapForStaff)
         chkUpdateRosterforShiftSwap.Checked = modSportal_SharedClasses.YNToBool(CStr(_customerSitesList.UpdateRosterOnShiftSwap))
 
         txtEmailEmpSwapRequestTo.Text = _customerSitesList.EmailSwapRequestTo
@@ -48,7 +48,7 @@ Partial Public Class frmPortalSetup
         ' This overrides the stored shift swap flag loaded above. With neither an email nor a push
         ' recipient, the option shows as off, so this check must stay after that assignment.
         If _customerSitesList.EmailSwapRequestTo = "" AndAlso _customerSitesList.PushSwapRequestsTo = "" Then
-            chkEnableShiftSwap(False) = False
+            chkStaffShiftSwapRequests(False) = False
         End If
 
         Dim lateClockSettings As cls_WlCustomerSitesList.cls_LateClockSettings
@@ -83,18 +83,18 @@ Partial Public Class frmPortalSetup
                 rdExp_YesRosters.Checked = True
                 rdExp_NoRosters.Checked = False
                 Roster_Div.Visible = True
-                chkExpShowComplete.Visible = True
+                chkexp_showcomplete.Visible = True
             Else
                 rd_Yes_Roster.Checked = False
                 rd_No_Roster.Checked = True
                 rdExp_YesRosters.Checked = False
                 rdExp_NoRosters.Checked = True
-                chkExpShowComplete.Visible = False
+                chkexp_showcomplete.Visible = False
                 Roster_Div.Visible = False
             End If
 
             chkViewCompleteRoster.Checked = .AllowViewCompleteRoster = LookupResourceString(12138)
-            chkExpShowComplete.Checked = chkViewCompleteRoster.Checked
+            chkexp_showcomplete.Checked = chkViewCompleteRoster.Checked
             chkBackDateLeave.Checked = .AllowBackDatedLeave = LookupResourceString(12138)
             chkViewUnpublished.Checked = .AllowViewingOfUnpublishedRoster = LookupResourceString(12138)
             ' Index 0 is chosen only for the 12132 value. Any other stored value, including an
@@ -116,7 +116,7 @@ Partial Public Class frmPortalSetup
                 txtStartOfWorkday.Value = CDate(.DayStartsAt)
             End If
 
-            rd_Yes_Activate.Checked = .SiteIsLive = StringResources2.StringTable.GetMessageText(12138)
+            rdyesactivate.Checked = .SiteIsLive = StringResources2.StringTable.GetMessageText(12138)
             updMaxLeaveCountForDay.Value = .MaxLeaveCountForDay
             chkAllowLVIntoPubRoster.Checked = .AllowLeaveRequestsIntoPublishedRoster = StringResources2.StringTable.GetMessageText(12138)
             Email_Admin_For_Requests_Div.Visible = chkEmailAdminLeave.Checked
@@ -126,7 +126,7 @@ Partial Public Class frmPortalSetup
             ' unchecked.
             chkExpShowNames.Checked = .ShowLeaveCalFor = StringResources2.StringTable.GetMessageText(346128)
             chkShowOtherNames.Checked = .ShowLeaveCalFor = StringResources2.StringTable.GetMessageText(346128)
-            chkExpSuppressNames.Checked = .ShowLeaveCalFor = LookupResourceString(732770)
+            chkEXPSupressnames.Checked = .ShowLeaveCalFor = LookupResourceString(732770)
             chkShowOtherCounts.Checked = .ShowLeaveCalFor = StringResources2.StringTable.GetMessageText(732770)
 
             showothersx.Visible = .LeaveBookingEnabled = StringResources2.StringTable.GetMessageText(12138)
@@ -209,14 +209,14 @@ Partial Public Class frmPortalSetup
                 Admin_Access_Now_Div.Visible = False
                 rd_Staffmember_Asadmin.Checked = True
                 txtAdminStaffName.Text = ""
-                txtAdminEmailAddress.Text = ""
+                txtemailaddressforadmin.Text = ""
             Else
                 Admin_Access_Now_Div.Visible = True
                 rd_Yes_Setup_Admin_Now.Checked = True
                 rd_Staffmember_Asadmin.Enabled = True
-                rd_NonStaffmember_Asadmin.Enabled = True
+                rd_NON_Staffmember_Asadmin.Enabled = True
                 rd_Staffmember_Asadmin.Checked = False
-                rd_NonStaffmember_Asadmin.Checked = False
+                rd_NON_Staffmember_Asadmin.Checked = False
                 Admin_Details_Div.Visible = False
                 Admin_Entry_NonStaff_Div.Visible = False
             End If
@@ -236,7 +236,7 @@ Partial Public Class frmPortalSetup
 
             ' A time zone the combo rejects is ignored, and the combo keeps its current text.
             Try
-                cmbTimezones.Text = .SiteTimeOffsetID
+                cmbTimzezones.Text = .SiteTimeOffsetID
             Catch ex As Exception
             End Try
 

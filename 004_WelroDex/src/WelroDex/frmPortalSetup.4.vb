@@ -32,7 +32,7 @@ Partial Public Class frmPortalSetup
     Sub SetTabView(InitialLoad As Boolean)
 
         'remove all tabs
-        Me.TabMasterControl.TabPages.Clear()
+        Me.tbsPortalSetup.TabPages.Clear()
 
         ' Both lists hold the same TabPage objects, so the list chosen later decides which tabs
         ' appear and in what order.
@@ -59,7 +59,7 @@ Partial Public Class frmPortalSetup
                 .Add(Me.tabManagementSetup)
                 .Add(Me.tabRosters)
                 .Add(Me.tabLeave)
-                .Add(Me.tabStaffNotes)
+                .Add(Me.tabDailyStaffNotes)
                 .Add(Me.tabEmailDetails)
                 .Add(Me.tabProcessingtypes)
                 .Add(Me.tabMobileApp)
@@ -69,18 +69,18 @@ Partial Public Class frmPortalSetup
             End With
 
             'Add Welcome Tab
-            Me.TabMasterControl.TabPages.Add(Me.tabWelcome)
+            Me.tbsPortalSetup.TabPages.Add(Me.tabWelcome)
         Else
             'Add the Staff or the Manager and Admin Tabs
             Dim tabs As System.Collections.Generic.List(Of TabPage) = _staffTabs
-            If Me.rd_Advanced.Checked Then
+            If Me.rdAdvanced.Checked Then
                 tabs = _adminTabs
             End If
 
             ' Tabs are added in list order, which is the order they show; the Clear above stops
             ' tabs from a previous mode staying on screen.
             For Each lp In tabs
-                Me.TabMasterControl.TabPages.Add(lp)
+                Me.tbsPortalSetup.TabPages.Add(lp)
             Next
         End If
 
@@ -97,7 +97,7 @@ Partial Public Class frmPortalSetup
         Email_Admin_For_Requests_Div.Visible = chkEmailAdminLeave.Checked
         Roster_Div.Visible = rd_Yes_Roster.Checked
         LeaveInfo_Div.Visible = rd_Yes_Allowleave.Checked
-        staffnotesemail_div.Visible = rd_Yes_StaffNotes.Checked
+        staffnotesemail_div.Visible = rdYesStaffNotes.Checked
         StaffNotesEmailList_Div.Visible = chkEmailStaffNotes.Checked
         DailyStfListenerList_Div.Visible = chkMultipleAuthDailyStf.Checked
 
@@ -117,7 +117,7 @@ Partial Public Class frmPortalSetup
         sql &= "SELECT SetSiteNon_Staff.SSNNSFullName + ' (' + SetSiteNon_Staff.SSNNSID + ')' as staffname, SetSiteNon_Staff.SSNNSID, SetSiteNon_Staff.SSNNSEmailaddress, SetSiteNon_Staff.SSNNSSite, SetSiteNon_Staff.SSNNSAdmin FROM SetSiteNon_Staff"
         ' The site and e-mail filters below apply to both branches of the UNION.
         sql &= ") AS siteadmins"
-        sql &= " WHERE sitecode = '" & ebutils.QuoteSqlString(Trim(SiteCode))
+        sql &= " WHERE sitecode = '" & (New ebutils).EscapeSql(Trim(SiteCode))
         sql &= "'"
         ' Excludes NULL and empty addresses.
         sql &= " AND len(STAFFEMAIL) > 0"

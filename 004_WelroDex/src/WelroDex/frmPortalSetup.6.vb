@@ -191,7 +191,7 @@ Partial Public Class frmPortalSetup
     End Sub
 
     Private Sub UpdateAdminAccessVisibility(sender As Object, e As EventArgs)
-        Admin_Access_Now_Div.Visible = rd_Yes_SetupAdminNow.Checked
+        Admin_Access_Now_Div.Visible = rd_Yes_Setup_Admin_Now.Checked
     End Sub
 
     Private Sub UpdateAdminSelectionVisibility(sender As Object, e As EventArgs)
@@ -200,7 +200,7 @@ Partial Public Class frmPortalSetup
         txtAdminstaffname.Text = ""
         txtemailaddressforadmin.Text = ""
         Admin_Selectionlist_Div.Visible = rd_Staffmember_Asadmin.Checked
-        Admin_Entry_NonStaff_Div.Visible = rd_NonStaffmember_Asadmin.Checked
+        Admin_Entry_NonStaff_Div.Visible = rd_NON_Staffmember_Asadmin.Checked
     End Sub
 
     Private Sub rdExpresTabEmail_Yes_CheckedChanged(sender As Object, e As EventArgs)

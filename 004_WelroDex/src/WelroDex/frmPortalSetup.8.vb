@@ -58,7 +58,7 @@ Namespace WelroDex
                     If rdAdvanced.Checked Then
                         .RosterEnabled = If(rd_Yes_Roster.Checked, "-1", "0")
                     ElseIf rdExpress.Checked Then
-                        .RosterEnabled = If(rdExpYesRosters.Checked, "-1", "0")
+                        .RosterEnabled = If(rdExp_YesRosters.Checked, "-1", "0")
                     End If
 
                     If chkBackDateLeave.Checked Then
@@ -104,7 +104,7 @@ Namespace WelroDex
                     End If
 
                     .AllowLeaveRequestsIntoPublishedRoster = If(chkAllowLVIntoPubRoster.Checked, "-1", "0")
-                    .AllowAvailability = If(rdYesUnavailability.Checked, "-1", "0")
+                    .AllowAvailability = If(rd_Yes_Unavailability.Checked, "-1", "0")
 
                     ' The last matching check wins. Suppressing names or showing counts overrides
                     ' showing names, and the default applies only when none of these boxes is
@@ -113,7 +113,7 @@ Namespace WelroDex
                     If chkEXPShowNames.Checked Or chkShowOtherNames.Checked Then
                         .ShowLeaveCalFor = StringTable.GetMessageText(346128)
                     End If
-                    If chkExpSuppressNames.Checked Or chkShowOtherCounts.Checked Then
+                    If chkEXPSupressnames.Checked Or chkShowOtherCounts.Checked Then
                         .ShowLeaveCalFor = StringTable.GetMessageText(732770)
                     End If
 
@@ -122,8 +122,8 @@ Namespace WelroDex
 
                     ' The time zone is set only when an entry is selected, so an empty selection
                     ' keeps the stored value.
-                    If cmbTimezones.SelectedIndex >= 0 Then
-                        .SiteTimeOffsetID = cmbTimezones.SelectedItem
+                    If cmbTimzezones.SelectedIndex >= 0 Then
+                        .SiteTimeOffsetID = cmbTimzezones.SelectedItem
                     End If
 
                     .DelayLeaveRequestNotifications = If(chkBatchLeaveEmails.Checked, "-1", "0")
@@ -177,12 +177,12 @@ Namespace WelroDex
                     ' string.
                     strLateClkAlert = SerialiseToJson(New cls_WlCustomerSitesList.cls_LateClockSettings() With {
                                             .CheckClockIn = chkCheckClockins(False),
-                                            .CheckClockOut = uctGroupCheck1(False),
-                                            .ClockInMinutesDiff = CInt(udcClockInMinDiff.Value),
+                                            .CheckClockOut = chkCheckClockouts(False),
+                                            .ClockInMinutesDiff = CInt(updClockInTolerance.Value),
                                             .ClockOutMinutesDiff = CInt(updClockOutTolerance.Value),
                                             .EmailAlertsTo = Trim(txtLateClockEmailTo.Text),
                                             .PushAlertsTo = Trim(txtLateClockPushTo.Text)
-                                        })
+                                        }, New String() {})
 
                     .LateClockSettingsJson = strLateClkAlert
 
@@ -196,9 +196,9 @@ Namespace WelroDex
                 UpdateSiteEditEmailStaffNotesPeople()
 
                 ' Logins and links are processed only when the administrator is being set up now.
-                If rdYesSetupAdminNow.Checked Then
+                If rd_Yes_Setup_Admin_Now.Checked Then
 
-                    If rdNonStaffMemberAsAdmin.Checked Then
+                    If rd_NON_Staffmember_Asadmin.Checked Then
 
                         oStaffBFS = oStaff
 

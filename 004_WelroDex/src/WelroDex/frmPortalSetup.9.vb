@@ -91,9 +91,9 @@ Partial Public Class frmPortalSetup
         End If
 
         If tbsPortalSetup.SelectedTab Is tabSecurity Then
-            If rdYesSetupAdminNow.Checked Then
+            If rd_Yes_Setup_Admin_Now.Checked Then
                 adminSelected = False
-                If rdStaffMemberAsAdmin.Checked Then
+                If rd_Staffmember_Asadmin.Checked Then
                     ExpGrid = Me.flexexpenseTypes
                     iyColumn = ExpGrid.Cols("").Index
                     ' The first matching row ends the scan; a grid with no rows leaves
@@ -111,15 +111,15 @@ Partial Public Class frmPortalSetup
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me, sMessage, MsgBoxStyle.OkOnly, Nothing)
                         Return isValid
                     End If
-                ElseIf rdNonStaffMemberAsAdmin.Checked Then
+                ElseIf rd_NON_Staffmember_Asadmin.Checked Then
                     ' Or checks both fields, so either one left blank stops the page.
-                    If txtAdminstaffname.Text = "" Or txtAdminEmailAddress.Text = "" Then
+                    If txtAdminstaffname.Text = "" Or txtemailaddressforadmin.Text = "" Then
                         isValid = False
                         sMessage = ""
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me, sMessage, MsgBoxStyle.OkOnly, Nothing)
                         txtAdminEmailsForLeave.Focus()
                         Return isValid
-                    ElseIf Utils.DownloadTable("" & "" & _nameFormatter.Squote(_selectedStaffName.ToString) & "" & _nameFormatter.Squote(Trim(txtAdminEmailAddress.Text)) & "").Rows.Count <> 0 Then
+                    ElseIf modSportal.Get_SportalTable("" & "" & _nameFormatter.Squote(_selectedStaffName.ToString) & "" & _nameFormatter.Squote(Trim(txtemailaddressforadmin.Text)) & "").Rows.Count <> 0 Then
                         sMessage = ""
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me, sMessage, MsgBoxStyle.OkOnly, Nothing)
                         isValid = False
@@ -164,7 +164,7 @@ Partial Public Class frmPortalSetup
 
         ' Only staff without a termination date count, and a null or empty UserPass both mean no
         ' login.
-        dt = Utils.DownloadTable("Select * from tblStaff where siteCode= " & _nameFormatter.Squote(SiteCode) & "and dtTerminate IS NULL and (UserPass IS NULL or UserPass = '') order by StaffId")
+        dt = modSportal.Get_SportalTable("Select * from tblStaff where siteCode= " & _nameFormatter.Squote(SiteCode) & "and dtTerminate IS NULL and (UserPass IS NULL or UserPass = '') order by StaffId")
 
         ' A missing table counts as zero staff rather than raising an error.
         If dt Is Nothing Then
@@ -180,7 +180,7 @@ Partial Public Class frmPortalSetup
 
         ' Both a password and an email are required here, so staff with a password but no email
         ' appear in neither count.
-        dt = Utils.DownloadTable("Select * from tblStaff where siteCode= " & _nameFormatter.Squote(SiteCode) & "and dtTerminate IS NULL and UserPass IS NOT NULL and UserPass <> '' and Email IS NOT NULL and Email <> '' order by StaffId")
+        dt = modSportal.Get_SportalTable("Select * from tblStaff where siteCode= " & _nameFormatter.Squote(SiteCode) & "and dtTerminate IS NULL and UserPass IS NOT NULL and UserPass <> '' and Email IS NOT NULL and Email <> '' order by StaffId")
 
         If dt Is Nothing Then
             Return 0
@@ -199,7 +199,7 @@ Partial Public Class frmPortalSetup
         If ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then Exit Sub
 
         ' Either leave option on its own is enough to show the panel.
-        If rdExp_YesLeave.Checked OrElse rdYesAllowLeave.Checked Then
+        If rdExp_YesLeave.Checked OrElse rd_Yes_Allowleave.Checked Then
             pnlexpMaxStaffOnleave.Visible = True
         Else
             Me.pnlexpMaxStaffOnleave.Visible = False

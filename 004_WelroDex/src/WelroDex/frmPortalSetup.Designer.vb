@@ -3,6 +3,31 @@ Partial Class frmPortalSetup
     Inherits System.Windows.Forms.Form
 
     Protected WithEvents tbsPortalSetup As System.Windows.Forms.TabControl
+    ' Pages, panels and inputs the setup code shows, hides and reads beside the ones above.
+    Protected WithEvents tabEmployeeSetup As System.Windows.Forms.TabPage
+    Protected WithEvents tabManagementSetup As System.Windows.Forms.TabPage
+    Protected WithEvents tabProcessingtypes As System.Windows.Forms.TabPage
+    Protected WithEvents TAbStaff As System.Windows.Forms.TabPage
+    Protected WithEvents tabRestore As System.Windows.Forms.TabPage
+    Protected WithEvents Tabconnection As System.Windows.Forms.TabPage
+    Protected WithEvents tabReview As System.Windows.Forms.TabPage
+    Protected WithEvents pnlEmailDetails As System.Windows.Forms.Panel
+    Protected WithEvents pnlBackDateLeave As System.Windows.Forms.Panel
+    Protected WithEvents pnlSetupDetails As System.Windows.Forms.Panel
+    Protected WithEvents pnlDelegates As System.Windows.Forms.Panel
+    Protected WithEvents Admin_Details_Div As System.Windows.Forms.Panel
+    Protected WithEvents Leave_Div As System.Windows.Forms.Panel
+    Protected WithEvents StaffNotes_Div As System.Windows.Forms.Panel
+    Protected WithEvents EmailStaffNotes_Div As System.Windows.Forms.Panel
+    Protected WithEvents StaffNotesEmailList_Div As System.Windows.Forms.Panel
+    Protected WithEvents MultipleListenerList_Div As System.Windows.Forms.Panel
+    Protected WithEvents DailyStfListenerList_Div As System.Windows.Forms.Panel
+    Protected WithEvents lblHelp As System.Windows.Forms.Label
+    Protected WithEvents updMaxLeavePerDay As System.Windows.Forms.NumericUpDown
+    Protected WithEvents updMaxLeaveCountForDay As System.Windows.Forms.NumericUpDown
+    Protected WithEvents flexexpenseTypes As C1.Win.C1FlexGrid.C1FlexGrid
+    Protected WithEvents TxtNoLogin As System.Windows.Forms.TextBox
+    Protected WithEvents txtWithLogin As System.Windows.Forms.TextBox
     Protected WithEvents tabWelcome As System.Windows.Forms.TabPage
     Protected WithEvents tabSecurity As System.Windows.Forms.TabPage
     Protected WithEvents tabExpressSelection As System.Windows.Forms.TabPage

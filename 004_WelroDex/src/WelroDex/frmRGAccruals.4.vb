@@ -34,7 +34,7 @@ Inherits frmRGBaseReport
                 ' An empty staff selection loads every site.
                 If relatedSelectedStaff.Count = 0 OrElse relatedSelectedStaff.ContainsKey(qSiteNumber) Then
 
-                    Dim cachedGroups As clGroups = siteFile.Site_Groups(Me)
+                    Dim cachedGroups As clGroups = siteFile.Site_Groups_V1(Me)
                     Dim cachedSettings As ObsaTo.Core.GarviDexSettings = siteFile.Site_GarviDex()
 
                     GroupList.Add(qSiteNumber, cachedGroups)

@@ -138,7 +138,7 @@ Partial Public Class frmRGAccruals
                 End If
 
                 staffListItem = Nothing
-                staffListItem = sf.StaffListItem(oStaff.StaffCode)
+                staffListItem = sf.StaffRecord(oStaff.StaffCode)
 
                 ' Terminated staff are dropped unless that option is on. Entries with no staff
                 ' list item get past this check and the department filter.
@@ -171,7 +171,7 @@ Partial Public Class frmRGAccruals
 
                     For leaveIdx As Integer = 0 To leave.Items.Count - 1
 
-                        If leave.Items(leaveIdx).StaffCode = staffListItem.ID Then
+                        If leave.Items(leaveIdx).StaffCode = staffListItem.Code Then
 
                             For leaveID As Integer = 0 To leave.Items(leaveIdx).LeaveReqs.Count - 1
 

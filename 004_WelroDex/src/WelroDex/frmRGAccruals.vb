@@ -108,5 +108,13 @@ Partial Public Class frmRGAccruals
     Friend Shared Sub SetColumnVisible9(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).Visible = value
     End Sub
+
+    Friend Shared Sub SetFlexGroups(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, FlexGroupControl).Groups = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
 End Class
 End Namespace

@@ -66,7 +66,7 @@ Partial Public Class frmRGBOOTReport
                 ' The pay-group list for each site is built once and then reused on later loads.
                 If Not _payGroupBoxes.ContainsKey(FilePath) Then
 
-                    Dim payGroups As ObsaTo.Core.PayGroups = site_file.PayGroups(ParentForm)
+                    Dim payGroups As ObsaTo.Core.PayGroups = site_file.Site_PayGroups(ParentForm)
                     Dim groupBox As New ComboBox
 
                     For groupIndex As Integer = 0 To payGroups.Current.Groups.Count - 1
@@ -89,9 +89,9 @@ Partial Public Class frmRGBOOTReport
                         Dim ROW As DataRow = DT.NewRow
 
                         ROW("Chk") = True
-                        ROW("StaffID") = EEStaff.StaffId
+                        ROW("StaffID") = EEStaff.Code
                         ROW("Mongo_Id") = EEStaff.Mongo_Id
-                        ROW("FullName") = site_file.FullStaffName(CStr(EEStaff.StaffId), False, Nothing)
+                        ROW("FullName") = site_file.FullStaffName(CStr(EEStaff.Code), False, Nothing)
                         ROW("Site") = FilePath
                         ROW("SiteName") = site_file.SiteName
                         ROW("PayGroups") = EEStaff.PayGroup

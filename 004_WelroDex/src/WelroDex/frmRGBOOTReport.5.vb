@@ -114,8 +114,8 @@ Partial Public Class frmRGBOOTReport
                 Dim SiteID As String = SRSites.SelectedSitesList(True).Keys(i)
 
                 Dim refSiteFiles As New clsSiteFiles(SiteID, _comodFiles.GarviDex, _comodFiles.Access, Nothing)
-                refSiteFiles.GetSiteName()
-                Dim StaffListSite As StaffList = refSiteFiles.StaffList()
+                refSiteFiles.SiteName()
+                Dim StaffListSite As StaffList = refSiteFiles.Site_Stafflist()
 
                 Dim FoundStaff As Boolean = False
                 For StaffListStaffsIDX As Integer = 0 To StaffListSite.Items.Count - 1

@@ -111,7 +111,7 @@ Partial Public Class frmRGBOOTReport
             Dim ST_Temp As clsSiteFiles = SitesFiles(KeySiteFile)
 
             Dim st_UserInfo As Core.UserSettings = ST_Temp.Site_UserSettings()
-            Dim st_RosterShiftInfo As Core.GarviDexSettings = ST_Temp.Site_GarviDexSettings()
+            Dim st_RosterShiftInfo As Core.GarviDexSettings = ST_Temp.Site_GarviDex()
 
             Dim TimeSheets As New List(Of Core.Timesheet)
             ST_Temp.Site_Stafflist()
@@ -157,7 +157,7 @@ Partial Public Class frmRGBOOTReport
 
                 Dim st_PayGroups As Core.PayGroups = ST_Temp.Site_PayGroups(Me.ParentForm)
                 Dim st_customisedAward As Core.CustomisedAward = ST_Temp.Site_CustomisedAward(Me.ParentForm)
-                Dim st_Award As Core.PayDetails = ST_Temp.Site_Awards()
+                Dim st_Award As Core.PayDetails = ST_Temp.Site_PayDetails()
                 Dim st_pubhol_ShiftsInfo As Core.PubHols = ST_Temp.Site_PubHols()
                 Dim st_LocHols As Core.PubHols = ST_Temp.Site_LocHols()
 
@@ -193,7 +193,7 @@ Partial Public Class frmRGBOOTReport
         Next
 
         ' Netting happens only when the user holds both financial permissions.
-        If _comodFiles.Access.IsActionAllowed(enumUserPerm.SEE_FINANCIALS) AndAlso _comodFiles.Access.IsActionAllowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+        If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
             'Calculate net amounts
             Dim ProcessedStaff As New List(Of String)
 
@@ -208,7 +208,7 @@ Partial Public Class frmRGBOOTReport
 
                     ' Both values are escaped and quoted so an apostrophe in a key can't break the
                     ' Select filter.
-                    Dim Filter As String = StringTable.StringTable.GetMessageText(552820) & _quoteUtils.SingleQuoteValue(_quoteUtils.EscapeSqlText(PeriodKey)) & StringTable.StringTable.GetMessageText(552846) & _quoteUtils.SingleQuoteValue(_quoteUtils.EscapeSqlText(StaffKey))
+                    Dim Filter As String = StringTable.StringTable.GetMessageText(552820) & _quoteUtils.Squote(_quoteUtils.EscapeSql(PeriodKey)) & StringTable.StringTable.GetMessageText(552846) & _quoteUtils.Squote(_quoteUtils.EscapeSql(StaffKey))
                     Dim StaffRows As DataRow() = TimeSheetDT.Select(Filter)
 
                     ' Only the first two matching rows are netted, and further rows are left as

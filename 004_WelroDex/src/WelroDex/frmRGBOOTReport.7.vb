@@ -245,11 +245,11 @@ Partial Public Class frmRGBOOTReport
         Dim MyCaption As String = BaseReportName
         Dim FromDate As String, ToDate As String
         Dim DateFrom As Date
-        DateFrom = SrPeriodSel.FromDate.Value
+        DateFrom = SrPeriodSel.dtpStart.Value
         ' The "/" in a custom format is replaced by the current culture's date separator, so only
         ' the day-month-year order is fixed.
         FromDate = DateFrom.ToString("dd/MM/yyyy")
-        ToDate = SrPeriodSel.ToDate.Value.ToString("dd/MM/yyyy")
+        ToDate = SrPeriodSel.dtpEnd.Value.ToString("dd/MM/yyyy")
         MyCaption &= " (For " & FromDate & " To " & ToDate
         ReportTitle = MyCaption
     End Sub

@@ -207,5 +207,9 @@ Partial Public Class frmRGBOOTReport
     Friend Shared Function IsActionAllowed(ByVal access As Object, ByVal Action As enumUserPerm) As Boolean
         Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, Action)
     End Function
+
+    Friend Shared Function EscapeSqlText(ByVal utils As Object, ByVal value As Object) As Object
+        Return DirectCast(utils, Global.WelroDex.Utils).EscapeSql(CStr(value))
+    End Function
 End Class
 End Namespace

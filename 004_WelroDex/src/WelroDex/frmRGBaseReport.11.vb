@@ -14,7 +14,15 @@ Partial Public Class frmRGBaseReport
 #End If
 #End Region
 #Region "Private Vars"
+    ' Repeats the designer field _ReportGroup (frmRGBaseReport.Designer.vb), the copy that is built; the report forms reach it under both names.
+#If False Then
     Friend WithEvents ReportGroup As FlexGroupControl
+#End If
+    Friend ReadOnly Property ReportGroup As FlexGroupControl
+        Get
+            Return _ReportGroup
+        End Get
+    End Property
 #End Region
 #Region "Private Events"
 #End Region
@@ -156,7 +164,7 @@ Partial Public Class frmRGBaseReport
     Public Sub ShowProgress(ByVal ShowIt As Boolean)
         ReportProgress.Visible = ShowIt
         lblProgress.Visible = ShowIt
-        lblDescription.Visible = ShowIt
+        lblDesc.Visible = ShowIt
     End Sub
 
 End Class

@@ -203,11 +203,11 @@ Partial Public Class frmRGBaseReport
 
             Next
 
-            Dim oGridPrint As clGridPrint = New clGridPrint(ReportGrid, Me.Text, btnCriteria.Text, _reportInfo.Landscape, True,
+            Dim oGridPrint As clGridPrint = New clGridPrint(ReportGrid, Me.Text, lblReportId.Text, _reportInfo.Landscape, True,
                                 GridActions.PageBreaksColNames, Colours.Standard.AlternateRowBackColour,
                                 1, Int32.MaxValue, _reportInfo.ShrinkToFit, _reportInfo.ColsToRepeatonOverflow)
 
-            oGridPrint.PrintGrid()
+            oGridPrint.Print()
 
             If _boolSupressCharts Then
 

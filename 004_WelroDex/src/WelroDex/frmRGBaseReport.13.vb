@@ -29,7 +29,7 @@ Partial Public Class frmRGBaseReport
             ' Print colours are applied to the total styles and to every node row only for this
             ' call. The view colours are put back after the Try block, so the grid returns to its
             ' screen look even when printing fails.
-            Call New clGridPrint(ReportGrid, Me.Text, lblReportId.Text, _reportInfo.Landscape, False, GridActions.PageBreaksColNames, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, _reportInfo.ShrinkToFit, _reportInfo.ColsToRepeatonOverflow).PrintGrid()
+            Call New clGridPrint(ReportGrid, Me.Text, lblReportId.Text, _reportInfo.Landscape, False, GridActions.PageBreaksColNames, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, _reportInfo.ShrinkToFit, _reportInfo.ColsToRepeatonOverflow).Print()
             If filterRowShown Then
                 ReportGrid.Rows(1).Visible = True
             End If
@@ -88,7 +88,7 @@ Partial Public Class frmRGBaseReport
         Dim report As clCustomReportsList.clCustomReport = customReport
         report.AllowSharing = chkShareWithOthers.Checked
         ' The changes below go to the object returned by Clone, not to GridActions itself.
-        report.SavedReportInfo = CType(GridActions.Clone(), clGRidActions)
+        report.SavedReportInfo = CType(GridActions.CloneMe(), clGRidActions)
         Dim actions As clGRidActions = report.SavedReportInfo
         For colIndex As Integer = 0 To ReportGrid.Cols.Count - 1
             If actions.ColAction.ContainsKey(ReportGrid.Cols(colIndex).Name) Then

@@ -19,7 +19,7 @@ Partial Public Class frmRGBaseReport
             Dim CurrentColumnCount As Long = GridActions.PrivateColumns.Count - 1
             Do While i <= CurrentColumnCount
                 ThisColumn = GridActions.PrivateColumns.Values(i)
-                Dim NewColumnProps As clGRidActions.ClColumnProperties = oSavedReport.SavedReportInfo.addColumn(ThisColumn.ColumnName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
+                Dim NewColumnProps As clGRidActions.ClColumnProperties = oSavedReport.SavedReportInfo.addColumn(ThisColumn.ColName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
                 NewColumnProps.IsPrivate = True
                 NewColumnProps.GroupBy = False
                 i = i + 1
@@ -27,8 +27,8 @@ Partial Public Class frmRGBaseReport
             ' Only runs after the private columns have been added, so the clone includes them.
             GridActions = oSavedReport.SavedReportInfo.CloneMe
             ApplyReportGridActions()
-            FGC.NumericActionColumns = GridActions.NumericActionCols
-            FGC.UpdateGroups()
+            ReportGroup.NumericActionColumns = GridActions.NumericActionColumns
+            ReportGroup.UpdateGroups()
             LoadContextMenu()
         End If
     End Sub
@@ -37,7 +37,7 @@ Partial Public Class frmRGBaseReport
         Dim ThisIndex As Integer
         Dim oReport As clCustomReportsList.clCustomReport
         If CustomReports.Count <> 0 Then
-            ThisIndex = CustomReports.IndexOf(CStr(cboReports.SelectedValue))
+            ThisIndex = CustomReports.IndexOf(CStr(cmbCustomReports.SelectedValue))
             If ThisIndex >= 0 Then
                 ' Cleared before the reload and reset so they do not pick up the deleted report's
                 ' id.

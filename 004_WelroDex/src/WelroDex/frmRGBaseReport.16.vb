@@ -6,7 +6,7 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits System.Windows.Forms.Form
 
-    ' Repeats ReportGrid (.4.vb line 27), HideToolStripMenuItem (.2.Designer.vb), UnhideToolStripMenuItem (.3.designer.vb) and ReportGroup (.11.vb line 11), the copies that are built.
+    ' Repeats ReportGrid (.4.vb line 27), HideToolStripMenuItem (.2.Designer.vb), UnhideToolStripMenuItem (.3.designer.vb) and ReportGroup (the designer's _ReportGroup, .Designer.vb), the copies that are built.
 #If False Then
     Friend WithEvents ReportGrid As C1FlexGrid
     Friend WithEvents HideToolStripMenuItem As ToolStripMenuItem
@@ -131,11 +131,11 @@ Partial Public Class frmRGBaseReport
             Case StringTableText.GetMessageText(547182), StringTableText.GetMessageText(547202)
                 cols = GridActions.HiddenColumns
             Case StringTableText.GetMessageText(248014)
-                cols = GridActions(clGRidActions.ClColumnProperties.ecolNumericActions.Total)
+                cols = GridActions.NumericActionColumns(clGRidActions.ClColumnProperties.ecolNumericActions.Total)
                 NumActionColumn(clGRidActions.ClColumnProperties.ecolNumericActions.Total,
                                 ReportGrid.Col, ms)
             Case StringTableText.GetMessageText(547172)
-                cols = GridActions(clGRidActions.ClColumnProperties.ecolNumericActions.Average)
+                cols = GridActions.NumericActionColumns(clGRidActions.ClColumnProperties.ecolNumericActions.Average)
                 NumActionColumn(clGRidActions.ClColumnProperties.ecolNumericActions.Average,
                                 ReportGrid.Col, ms)
         End Select
@@ -248,8 +248,8 @@ Partial Public Class frmRGBaseReport
             For j As Integer = 0 To .ColumnFormats.Count - 1
                 Dim colindex As Integer = ReportGrid.Cols.IndexOf(.ColumnFormats.Keys(j))
                 If colindex >= 0 Then
-                    If .ColumnFormats.Values(j).Format <> "" Then
-                        ReportGrid.Cols(colindex).Format = .ColumnFormats.Values(j).Format
+                    If .ColumnFormats.Values(j).ColumnFormat <> "" Then
+                        ReportGrid.Cols(colindex).Format = .ColumnFormats.Values(j).ColumnFormat
                     End If
                 End If
             Next

@@ -48,7 +48,7 @@ Partial Public Class frmRGBaseReport
         ' False is passed only when values were captured and Remember is ticked. Every other case
         ' passes True.
         If ControlValues.Count > 0 Then
-            If chkRemember.Checked Then
+            If chkSaveRunTimeSettings.Checked Then
                 WriteLastRunSettingsForUser(False)
             Else
                 WriteLastRunSettingsForUser(True)
@@ -87,7 +87,7 @@ Partial Public Class frmRGBaseReport
 
         ' Set even when there are no data rows, so the totals panel always follows the selected
         ' tab.
-        pnlGrandTotal.Visible = (C1TabControl.SelectedTab Is ReportTab)
+        pnlGrdTotal.Visible = (C1TabControl.SelectedTab Is ReportTab)
         ' Data rows only, excluding fixed header rows; 12 rows with 1 fixed gives 11. At zero, the
         ' labels keep their previous values.
         Tot = (ReportGrid.Rows.Count - ReportGrid.Rows.Fixed)
@@ -110,9 +110,9 @@ Partial Public Class frmRGBaseReport
                 handling = CSng(ReportGrid.Aggregate(AggregateEnum.Count, r, sc, sr, sc, CType(57, AggregateFlags)))
                 Sum = CSng(ReportGrid.Aggregate(AggregateEnum.Sum, r, sc, sr, sc, CType(57, AggregateFlags)))
                 Avg = CSng(ReportGrid.Aggregate(AggregateEnum.Average, r, sc, sr, sc, CType(57, AggregateFlags)))
-                lblAvgVal.Text = Avg.ToString("0")
-                lblHandlingVal.Text = handling.ToString("0")
-                lblSumVal.Text = Sum.ToString("0")
+                lblavg.Text = Avg.ToString("0")
+                lblcount.Text = handling.ToString("0")
+                lblSum.Text = Sum.ToString("0")
                 lblTotRows.Text = Tot.ToString("0")
             Catch ex As Exception
             End Try
@@ -129,8 +129,8 @@ Partial Public Class frmRGBaseReport
         Dim ColVisible As Boolean
         Dim Menus As List(Of ToolStripMenuItem) = {TotalToolStripMenuItem, AverageToolStripMenuItem, HideToolStripMenuItem}.ToList()
         With GridActions
-            For c As Long = 0 To .NumericColumns(Nothing).Count - 1
-                lColName = .NumericColumns(Nothing).Values(c).ColName
+            For c As Long = 0 To .NumericActionColumns(Nothing).Count - 1
+                lColName = .NumericActionColumns(Nothing).Values(c).ColName
                 DontRemove = .ColAction(lColName).IsPrivate
                 HideIt = Not .ColAction(lColName).Visible AndAlso Not DontRemove
                 WasColAdded = ReportGrid.Cols.IndexOf(lColName) >= 0
@@ -167,7 +167,7 @@ Partial Public Class frmRGBaseReport
         ' Must stay paired with the EnableSaveSettings(True) at the end. An exit between them
         ' would leave saving switched off.
         EnableSaveSettings(False)
-        If chkRemember.Checked Then
+        If chkSaveRunTimeSettings.Checked Then
             ControlValues = GetValuesForControls(Me)
         Else
             ControlValues.Clear()
@@ -182,12 +182,12 @@ Partial Public Class frmRGBaseReport
         If LoadCustomReportID = "" Then
             SetValuesForControls(Me, DefaultValues)
             ControlValues.Clear()
-            chkRemember.Checked = False
+            chkSaveRunTimeSettings.Checked = False
         Else
             If Not LoadSavedControlValuesFromCustomReport() Then
                 SetValuesForControls(Me, DefaultValues)
                 ControlValues.Clear()
-                chkRemember.Checked = False
+                chkSaveRunTimeSettings.Checked = False
             End If
         End If
         ' The report is only re-run when its tab is showing.

@@ -77,7 +77,7 @@ Partial Public Class frmRGBaseReport
                 Try
                     Obj.Backcolor = System.Drawing.Color.Transparent
                 Catch ex As Exception
-                    Logit(ex)
+                    LogError(ex)
                 End Try
             Next
             Exit Sub
@@ -102,7 +102,7 @@ Partial Public Class frmRGBaseReport
         End Get
         Set(ByVal value As Boolean)
             ' Turning this on removes the filter row, but turning it off does not bring it back.
-            If Value Then Me.FlexGroup.FilterRow = False
+            If Value Then Me._ReportGroup.FilterRow = False
             IsFormattingApplied = Value
         End Set
     End Property

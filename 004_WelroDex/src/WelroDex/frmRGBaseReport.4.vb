@@ -156,7 +156,7 @@ Partial Public Class frmRGBaseReport
         End Get
         Set(ByVal value As Boolean)
             _reportInfo.Landscape = value
-            ckLandscape.Checked = value
+            chkLandscape.Checked = value
 
 
         End Set
@@ -183,6 +183,16 @@ Partial Public Class frmRGBaseReport
 
         End Set
     End Property
+
+    ' The report forms are made with New() and set their title, ID and steps themselves.
+    Sub New()
+        InitializeComponent()
+
+        Me.DoNewLook()
+
+        GridActions = New clGRidActions(_ReportGroup.Grid, _ReportGroup.Styles("grid"))
+
+    End Sub
 
     Sub New(ByVal ReportInfo As clReportInfo)
         InitializeComponent()
@@ -214,7 +224,7 @@ Partial Public Class frmRGBaseReport
     End Sub
 
     Public Sub SetTabs()
-        Tabs.SelectedIndex = 0
+        C1TabControl.SelectedIndex = 0
     End Sub
 
     ''' <summary>
@@ -283,7 +293,7 @@ Partial Public Class frmRGBaseReport
 
         ' Criteria are stored passed through StringToFromB64; LoadLastRunSettingsForUser passes
         ' them back through the same function before deserializing.
-        ReportCrit = Utilities.StringToFromB64(SavedCriteria)
+        ReportCrit = Utilities.StringToFromB64(SavedCriteria, "ToB64")
         If ReportCrit = "" Then
             Exit Sub
         End If
@@ -325,7 +335,7 @@ Partial Public Class frmRGBaseReport
                 ' We only have the ability for one per user per report. 
                 pf = CStr(dt.Rows(0)("Criteria"))
                 If pf <> "" Then
-                    Dim df As String = Utilities.StringToFromB64(pf)
+                    Dim df As String = Utilities.StringToFromB64(pf, "FromB64")
                     ' Replaces the whole ControlValues list; empty or missing criteria leave the
                     ' current values as they are.
                     ControlValues = GenericXmlSerializer.DeserializeObject(Of clUnSortedList(Of String, String))(df)

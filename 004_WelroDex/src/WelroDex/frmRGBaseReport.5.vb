@@ -13,6 +13,9 @@ Partial Public Class frmRGBaseReport
 
 #Region "Declarations"
 
+    ' The column of the custom-report picker's table that is shown.
+    Private Const cCustomRepName As String = "Name"
+
     ''' <summary>
     ''' Loading stays True for the whole rebuild so handlers can ignore the selection changes caused
     ''' by clearing and rebinding the picker.
@@ -23,7 +26,7 @@ Partial Public Class frmRGBaseReport
         ' changed while a data source is bound.
         cmbCustomReports.DataSource = Nothing
         cmbCustomReports.Items.Clear()
-        CustomReports.ReadCustomReportsForUserBySite2(ReportIdentifier, UserName)
+        CustomReports.ReadCustomReportsForUserBySite(ReportIdentifier, UserName)
 
         Dim T As DataTable
         Dim R As DataRow
@@ -64,7 +67,7 @@ Partial Public Class frmRGBaseReport
             If M Then
                 Try
                     cmbCustomReports.SelectedValue = LoadCustomReportID
-                    cmbOrientation.Enabled = (cmbCustomReports.SelectedIndex > 0)
+                    btnRemoveCustom.Enabled = (cmbCustomReports.SelectedIndex > 0)
                 Catch ex As Exception
                     ' If selection fails, the picker falls back to the blank row.
                     cmbCustomReports.SelectedIndex = 0
@@ -114,7 +117,7 @@ Partial Public Class frmRGBaseReport
             ColName = col.Name
             ' Columns without a name cannot be keyed in GridActions, so they are skipped.
             If ColName = "" Then Exit Sub
-            GridActions.addColumn(ColName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).Sort = col.Sort
+            GridActions.addColumn(ColName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).ColSort = col.Sort
         ElseIf ActionPerformed = FlexGroupControl.eCustomisationAction.ColumnMoved Then
             Dim c As C1.Win.C1FlexGrid.Column
             If TypeOf sender Is C1.Win.C1FlexGrid.C1FlexGrid Then

@@ -34,7 +34,7 @@ Partial Public Class frmRGBaseReport
         Customised(sender, FlexGroupControl.eCustomisationAction.GroupChange)
         DoPageBreakCheckBoxes()
         UpdateCols(sender, _ReportGroup.Groups)
-        AddColToMenu(AddPageBreakColToolStripMenuItem2, GridActions.PageBreaks)
+        AddColToMenu(PageBreakToolStripMenuItem, GridActions.PageBreaks)
     End Sub
 
     Public Sub DoPageBreakCheckBoxes()
@@ -122,12 +122,22 @@ Partial Public Class frmRGBaseReport
         DoPageBreakCheckBoxes()
     End Sub
 
+    ''' <summary>
+    ''' Handles GroupsChanged (and a page-break tick): the column menus are rebuilt and the grouped
+    ''' columns resized for the new grouping. Nothing is done while the form is still loading.
+    ''' </summary>
+    Public Sub UpdateCols(ByVal Sender As Object, ByVal GroupsAsCsv As String)
+        If Loading Then Exit Sub
+        LoadContextMenu()
+        ReportGridLoaded()
+    End Sub
+
     Public Sub LoadContextMenu()
-        AddColToMenu(AddColToolStripMenuItem2, GridActions.HiddenColumns)
+        AddColToMenu(UnhideToolStripMenuItem, GridActions.HiddenColumns)
         AddColToMenu(PageBreakToolStripMenuItem, GridActions.PageBreaks)
-        AddColToMenu(Nothing, GridActions(Nothing), clGRidActions.ClColumnProperties.ecolNumericActions.Total)
-        AddColToMenu(Nothing, GridActions(Nothing), clGRidActions.ClColumnProperties.ecolNumericActions.Average)
-        AddColToMenu(Nothing, GridActions(Nothing), clGRidActions.ClColumnProperties.ecolNumericActions.Count)
+        AddColToMenu(Nothing, GridActions.NumericActionColumns(Nothing), clGRidActions.ClColumnProperties.ecolNumericActions.Total)
+        AddColToMenu(Nothing, GridActions.NumericActionColumns(Nothing), clGRidActions.ClColumnProperties.ecolNumericActions.Average)
+        AddColToMenu(Nothing, GridActions.NumericActionColumns(Nothing), clGRidActions.ClColumnProperties.ecolNumericActions.Count)
     End Sub
 
     Private Sub frmRGBaseReport_Load(sender As Object, e As EventArgs)
@@ -144,7 +154,7 @@ Partial Public Class frmRGBaseReport
         AddHandler _ReportGroup.GroupsChanged, AddressOf GridActions.GroupsChanged
         AddHandler _ReportGroup.GroupsChanged, AddressOf SetCheckBoxes
         AddHandler _ReportGroup.GroupsChanged, AddressOf UpdateCols
-        AddHandler _ReportGroup.Grid.AfterDataRefresh, AddressOf LoadReportFromFlexGrid
+        AddHandler _ReportGroup.Grid.AfterDataRefresh, AddressOf ReportGridLoaded
         AddHandler _ReportGroup.Grid.MouseDown, AddressOf ShowGridContextMenu
         AddHandler _ReportGroup.GridSorted, AddressOf Aftersort
         AddHandlerForCustomisation()
@@ -156,7 +166,7 @@ Partial Public Class frmRGBaseReport
         ResizeCollectors()
         IsBusy = False
         UpdateNavigationButtons()
-        CustomisationButton.Enabled = Not _comodFiles.Access.IsSystemEngineerUser
+        CustomisationButton.Enabled = Not _comodFiles.Access.IsSystemEngineer
         ' The window is sized to 80% of the working area. For example, 1920x1040 gives 1536x832.
         Me.Size = New Drawing.Size(My.Computer.Screen.WorkingArea.Width * 0.8, My.Computer.Screen.WorkingArea.Height * 0.8)
         ' The colour settings below are skipped in the designer.

@@ -162,7 +162,7 @@ Partial Public Class frmRGBaseReport
         ReportGrid.Cols.Fixed = 1
 
         GridActions.ResetCols()
-        ReportGroup.NumericActionColumns = GridActions.NumericColumns
+        ReportGroup.NumericActionColumns = GridActions.NumericActionColumns
         _ReportGroup.PrivateColumnNames = GridActions.PrivateColumns
         LoadContextMenu()
 

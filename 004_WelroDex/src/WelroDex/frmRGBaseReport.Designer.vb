@@ -18,10 +18,7 @@ Partial Class frmRGBaseReport
     Friend WithEvents lblReportId As System.Windows.Forms.Label
     Friend WithEvents LBLRLBL As System.Windows.Forms.Label
     Friend WithEvents scReport As System.Windows.Forms.SplitContainer
-    ' Repeats, under its backing-field name, WithEvents ReportGroup of frmRGBaseReport.11.vb (line 11), the copy that is built.
-#If False Then
     Friend WithEvents _ReportGroup As FlexGroupControl
-#End If
     Friend WithEvents ToolTips2 As System.Windows.Forms.ToolTip
     Friend WithEvents btnSaveCustom As System.Windows.Forms.Button
     Friend WithEvents cmbCustomReports As System.Windows.Forms.ComboBox

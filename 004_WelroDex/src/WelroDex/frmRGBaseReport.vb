@@ -154,7 +154,7 @@ Partial Public Class frmRGBaseReport
     End Function
 
     Friend Shared Function Run_DramerexSqlCmd(ByVal SqlT As String) As String
-        Return Global.WelroDex.DramerexRestAPI.restModDramerex.Run_DramerexSqlCmd(SqlT)
+        Return Global.WelroDex.SportalRestAPI.restModSportal.Run_SportalSqlCmd(SqlT)
     End Function
 
     Friend Shared Function GetAllowMerging(ByVal target As Object) As C1.Win.C1FlexGrid.AllowMergingEnum
@@ -199,6 +199,10 @@ Partial Public Class frmRGBaseReport
 
     Friend Shared Function IsRestrictDepartments(ByVal target As Object) As Boolean
         Return DirectCast(target, clAccess).RestrictDepartments
+    End Function
+
+    Friend Function GetHideSitesTimer() As Windows.Forms.Timer
+        Return HideSitesTimer
     End Function
 End Class
 

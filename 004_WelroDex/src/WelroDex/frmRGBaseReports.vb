@@ -15,7 +15,7 @@ Partial Class frmRGBaseReport
     ''' <param name="WhichMenu"></param>
     ''' <param name="whichlist"></param>
     ''' <param name="ninfotype"></param>
-    Public Sub AddColToMenu(ByVal WhichMenu As ToolStripMenuItem, ByRef whichlist As Object, ByVal ninfotype As clGRidActions.ClColumnProperties.ecolNumericActions)
+    Public Sub AddColToMenu(ByVal WhichMenu As ToolStripMenuItem, ByRef whichlist As Object, Optional ByVal ninfotype As clGRidActions.ClColumnProperties.ecolNumericActions = clGRidActions.ClColumnProperties.ecolNumericActions.None)
         Dim MenuToDo As ToolStripMenuItem = Nothing
         Dim PairedMenu As ToolStripMenuItem = Nothing
         Dim sAction As String = ""
@@ -46,12 +46,12 @@ Partial Class frmRGBaseReport
         If ninfotype = clGRidActions.ClColumnProperties.ecolNumericActions.Total Then
             MenuToDo = TotalToolStripMenuItem
             sAction = StringTable.StringTable.GetMessageText(248014)
-            whichlist = GridActions(ninfotype)
+            whichlist = GridActions.NumericActionColumns(ninfotype)
         End If
         If ninfotype = clGRidActions.ClColumnProperties.ecolNumericActions.Average Then
             MenuToDo = AverageToolStripMenuItem
             sAction = StringTable.StringTable.GetMessageText(547172)
-            whichlist = GridActions(ninfotype)
+            whichlist = GridActions.NumericActionColumns(ninfotype)
         End If
 
         If MenuToDo IsNot Nothing Then
@@ -80,7 +80,7 @@ Partial Class frmRGBaseReport
                         lblHeading = New ToolStripLabel
                         lblHeading.Text = StringTable.StringTable.GetMessageText(547252)
                         .DropDownItems.Add(lblHeading)
-                    ElseIf GridActions(ninfotype).Count > 0 Then
+                    ElseIf GridActions.NumericActionColumns(ninfotype).Count > 0 Then
                         mnuHeader = .DropDownItems.Add(StringTable.StringTable.GetMessageText(381320))
                         AddHandler mnuHeader.Click, AddressOf menuaction
                         mnuHeader.Tag = sAction
@@ -91,7 +91,7 @@ Partial Class frmRGBaseReport
                     End If
                     'create the menu options as a set for each column. After seperator
                     If ninfotype <> clGRidActions.ClColumnProperties.ecolNumericActions.None Then
-                        For Each ColProps As clGRidActions.ClColumnProperties In GridActions(ninfotype).Values
+                        For Each ColProps As clGRidActions.ClColumnProperties In GridActions.NumericActionColumns(ninfotype).Values
                             sCol = ColProps.ColName
                             ' Only columns whose action still matches are listed; a column
                             ' switched off stays in the collection but gets no item.
@@ -151,12 +151,12 @@ Partial Class frmRGBaseReport
         ' action off for every column that has it.
         If ActionText = StringTable.StringTable.GetMessageText(381320) Then
             'turn the action off for all the columns that have it
-            For Each ColProps As clGRidActions.ClColumnProperties In GridActions(Action).Values
+            For Each ColProps As clGRidActions.ClColumnProperties In GridActions.NumericActionColumns(Action).Values
                 ColProps.NumericAction = clGRidActions.ClColumnProperties.ecolNumericActions.None
             Next
         ElseIf ReportGrid.Cols.IndexOf(ActionText) > 0 Then
             sCols = ActionText
-            If GridActions(Nothing).Keys.IndexOf(sCols) >= 0 Then
+            If GridActions.NumericActionColumns(Nothing).Keys.IndexOf(sCols) >= 0 Then
                 GridActions.ColInfo(sCols).NumericAction = clGRidActions.ClColumnProperties.ecolNumericActions.None
             Else
                 'or turn it on for the selected column
@@ -169,8 +169,8 @@ Partial Class frmRGBaseReport
             End If
         End If
         ' Store the updated actions on the report group before the menus are rebuilt from them.
-        _ReportGroup.NumericActionColumns = GridActions(Nothing)
-        oList = GridActions(Nothing)
+        _ReportGroup.NumericActionColumns = GridActions.NumericActionColumns(Nothing)
+        oList = GridActions.NumericActionColumns(Nothing)
         ' With no menu passed, only Action picks the menu to rebuild; when Action is None, no menu
         ' is rebuilt.
         AddColToMenu(Nothing, oList, Action)

@@ -149,7 +149,7 @@ Partial Public Class frmRGClockOnDeptandRole
 
     Public Sub LoadStaff()
 
-        If SRSites.HasReturned(REFRESH_STAFF) Then
+        If SRStaffSel.ucchkSelStaff(False) Then
 
 
             SRStaffSel.SiteList = SRSites.SelectedSitesGarviDexList

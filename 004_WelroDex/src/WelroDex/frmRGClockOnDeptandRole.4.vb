@@ -24,13 +24,13 @@ Partial Public Class frmRGClockOnDeptandRole
         If String.IsNullOrEmpty(SiteCode) Then Exit Sub
         MasterRosterKeys = New SortedList(Of String, List(Of Split))
 
-        Dim PeriodClockTimes As List(Of ClockTimes) = ThisSiteInfo.Site_ListOfClockTimes(Me.SrPeriodSel.dtStartDate.Value, Me.SrPeriodSel.dtEndDate.Value)
+        Dim PeriodClockTimes As List(Of ClockTimes) = ThisSiteInfo.Site_ListOfClockTimes(Me.SrPeriodSel.dtpStart.Value, Me.SrPeriodSel.dtpEnd.Value)
         PrintSubSeperate = Me.SRSites.chkReportAsSubsites.Checked AndAlso _comodFiles.GarviDex.PrintSubSitesSeperatelty
         ' When this location acts as the central payroll bureau, sub sites are always reported
         ' separately, whatever the checkbox says.
         If _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then PrintSubSeperate = True
         ' The dummy site adjustment applies only when sub sites are reported separately.
-        If PrintSubSeperate Then PeriodClockTimes = ThisSiteInfo.AdjustForDummySites(PeriodClockTimes)
+        If PrintSubSeperate Then PeriodClockTimes = ThisSiteInfo.AdjustForDummysites_FromCentralised(PeriodClockTimes)
         ThisSiteInfo.Site_Stafflist()
 
         'first add in the clock timesheets
@@ -41,7 +41,7 @@ Partial Public Class frmRGClockOnDeptandRole
             For DayIndex = 0 To LastDay
                 ThisDate = Timesheet.StartDate.AddDays(DayIndex)
                 ' The accepted days run from the start date through the day after the end date.
-                If ThisDate >= Me.SrPeriodSel.dtStartDate.Value.Date AndAlso ThisDate <= Me.SrPeriodSel.dtEndDate.Value.Date.AddDays(1) Then
+                If ThisDate >= Me.SrPeriodSel.dtpStart.Value.Date AndAlso ThisDate <= Me.SrPeriodSel.dtpEnd.Value.Date.AddDays(1) Then
                     For Each ClkEntry As ClockTimes.Entry In Timesheet.Days(ThisDate).Entries
                         Dim ClkIndex As Integer
                         Dim StartTimes As List(Of ClockTimes.ClockTime)
@@ -97,7 +97,7 @@ Partial Public Class frmRGClockOnDeptandRole
                         ' are restricted and not all of them are accessible.
                         If ThisSiteInfo.RestrictDepartments Then
                             If Not ThisSiteInfo.AllDepartmentsAccessible Then
-                                If Not ThisSiteInfo.StaffInAllowedDepartments(StaffRecord) Then Continue For
+                                If Not ThisSiteInfo.EmployeeInAllowedDepts(StaffRecord) Then Continue For
                             End If
                         End If
                         WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(ThisSiteInfo.SiteCode, StaffRecord, Me.rbtnname.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)

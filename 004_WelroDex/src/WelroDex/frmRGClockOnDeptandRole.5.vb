@@ -163,7 +163,7 @@ Partial Public Class frmRGClockOnDeptandRole
             KeyDept = StaffKey.Split("~"c)(2)
             KeyRole = StaffKey.Split("~"c)(3)
 
-            StaffIndex = ThisInfo.Site_Stafflist().FindStaffIndex(KeyStaffCode, True)
+            StaffIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(ThisInfo.Site_Stafflist(), KeyStaffCode, True)
 
             ' Staff codes not found in the site staff list produce no rows.
             If StaffIndex < 0 Then Continue For
@@ -172,7 +172,7 @@ Partial Public Class frmRGClockOnDeptandRole
 
             ' Under department restriction without full access, staff outside the allowed
             ' departments are left out.
-            If ThisInfo.RestrictDepartments AndAlso Not ThisInfo.AllDepartmentsAccessible AndAlso Not ThisInfo.IsEmployeeInAllowedDepts(ThisStaff) Then Continue For
+            If ThisInfo.RestrictDepartments AndAlso Not ThisInfo.AllDepartmentsAccessible AndAlso Not ThisInfo.EmployeeInAllowedDepts(ThisStaff) Then Continue For
 
             StaffName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(SiteCode, ThisStaff, rbSurnameFirstName.Checked, False, False, False, False, False, False, False)
             SiteName = ThisInfo.SiteName
@@ -243,7 +243,7 @@ Partial Public Class frmRGClockOnDeptandRole
 
                 StaffleaveRoles = ThisInfo.Site_LeaveRoles(Me)
 
-                SitePayGroups = ThisInfo.Site_Groups(Me)
+                SitePayGroups = ThisInfo.Site_Groups_V1(Me)
 
                 ThisInfo.Site_PayGroups(Me)
 

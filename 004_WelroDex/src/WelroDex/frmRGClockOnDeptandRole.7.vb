@@ -68,12 +68,12 @@ Partial Public Class frmRGClockOnDeptandRole
 
         NotesbySite = New SortedList(Of String, SortedList(Of Date, SortedList(Of String, String)))
 
-        ldte_date = SrPeriodSel.DateRangeStart.Value
+        ldte_date = SrPeriodSel.dtpStart.Value
         ' Both ends of the range are cut to the date alone, so any time of day chosen in the
         ' pickers is ignored.
         StartDate = ldte_date.Date
 
-        ldte_date = SrPeriodSel.DateRangeEnd.Value
+        ldte_date = SrPeriodSel.dtpEnd.Value
         EndDate = ldte_date.Date
 
         l_rostersites = (SRSites(False) - 1)
@@ -271,10 +271,10 @@ Partial Public Class frmRGClockOnDeptandRole
         hmonwork = BaseReportName
 
         ' l_EndDate is reused here to hold the range start before it holds the range end.
-        l_EndDate = SrPeriodSel.DateRangeStart.Value
+        l_EndDate = SrPeriodSel.dtpStart.Value
         l_startdate = l_EndDate.ToString(StringTable.StringTable.GetMessageText(17108))
 
-        l_EndDate = SrPeriodSel.DateRangeEnd.Value
+        l_EndDate = SrPeriodSel.dtpEnd.Value
         l_enddatestring = l_EndDate.ToString(CStr(GetResourceString(17108)))
 
         hmonwork = hmonwork & StringTable.StringTable.GetMessageText(554788)

@@ -286,6 +286,10 @@ Partial Public Class frmRGClockOnDeptandRole
     Friend Shared Sub SetColumnPageBreak3(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).PageBreak = value
     End Sub
+
+    Friend Shared Function QuoteString(ByVal utils As Object, ByVal value As Object) As Object
+        Return DirectCast(utils, Global.WelroDex.Utils).Squote(CStr(value))
+    End Function
 End Class
 
 End Namespace

@@ -187,10 +187,10 @@ Public Class frmRGClockTimes
     ''' <summary>
     ''' Adds one clock pair as a row. Notes and DeviceID are written only when their columns exist.
     ''' </summary>
-    Public Sub AddToTable(ByVal SiteCode, ByVal Sitename, ByVal StaffCode, ByVal StaffName,
-                          ByVal Department, ByVal Role, ByVal CLocation, ByVal WeekNum,
-                          ByVal ClockDate, ByVal ClockinTime, ByVal ClockOutTime, ByVal TotalMins, ByVal MobileCoord, ByVal MobileManualLoc,
-                          ByVal Notes, ByVal IsMobile As Boolean)
+    Public Sub AddToTable(ByVal SiteCode As Object, ByVal Sitename As Object, ByVal StaffCode As Object, ByVal StaffName As Object,
+                          ByVal Department As Object, ByVal Role As Object, ByVal CLocation As Object, ByVal WeekNum As Object,
+                          ByVal ClockDate As Object, ByVal ClockinTime As Object, ByVal ClockOutTime As Object, ByVal TotalMins As Object, ByVal MobileCoord As Object, ByVal MobileManualLoc As Object,
+                          ByVal Notes As Object, ByVal IsMobile As Boolean)
 
         Dim DR As DataRow
 

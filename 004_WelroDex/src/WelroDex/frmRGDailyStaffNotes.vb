@@ -88,7 +88,7 @@ Public Class frmRGDailyStaffNotes
     ''' several sites, only the plain date range is offered.
     ''' </summary>
     Public Sub LoadPeriods()
-        If _frmSiteSel.GridSitesCount(False) = 1 Then
+        If _frmSiteSel.SelectedSitesListCount(False) = 1 Then
             _frmPeriodSel.ShowPeriodSel = True
             _frmPeriodSel.SiteList = _frmSiteSel.SelectedSitesGarviDexList
         Else
@@ -106,7 +106,7 @@ Public Class frmRGDailyStaffNotes
 
         Select Case TabIndex
             Case 0 'Site Selection
-                If _frmSiteSel.GridSitesCount(False) = 0 Then
+                If _frmSiteSel.SelectedSitesListCount(False) = 0 Then
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, "No sites are selected" & vbNewLine & "Please either select a site above or select a higher level site.", MsgBoxStyle.Exclamation, "Error")
                     Return False
                 End If
@@ -167,7 +167,7 @@ Public Class frmRGDailyStaffNotes
 
             ' A site code that appears more than once is loaded once, and the first loaded files
             ' are kept.
-            For Ctr As Integer = 0 To _frmSiteSel.GridSitesCount(False) - 1
+            For Ctr As Integer = 0 To _frmSiteSel.SelectedSitesListCount(False) - 1
                 CurrSiteCode = _frmSiteSel.SelectedSitesList(False).Keys(Ctr)
 
                 Sitert = CompilerShims.RosterHelpers.GetSiteFiles(Me, CurrSiteCode, GarviDexSettings, Access)

@@ -26,6 +26,22 @@ Public Class frmRGDateRangeOrPeriodSelection
         Month
     End Enum
 
+    ''' <summary>
+    ''' The title and help of the report step that holds this selection (the texts the reports
+    ''' give their period step).
+    ''' </summary>
+    Public Shared ReadOnly Property ReportTitle As String
+        Get
+            Return CStr(StringTable.StringTable.GetMessageText(548742))
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property ReportInstructions As String
+        Get
+            Return CStr(StringTable.StringTable.GetMessageText(553418))
+        End Get
+    End Property
+
     Public Property SiteList() As SortedList(Of String, clGarviDexSettings)
         Get
             Return m_SiteList

@@ -77,10 +77,10 @@ Partial Public Class frmRGExceptions
 
         s = AddStep(LookupString(561642), LookupString(561642), 1, tpCompare)
 
-        s = AddStep(LookupString(548742), SubTitles.Item(CompilerShims.RosterHelpers.ListIndex.SelectPeriod), 2, Nothing)
+        s = AddStep(LookupString(548742), CompilerShims.RosterHelpers.GetListItemText(CompilerShims.RosterHelpers.ListIndex.SelectPeriod), 2, Nothing)
         AddCollectorToStep(s, DateRangeOrPeriodSelection, DockStyle.Fill)
 
-        s = AddStep(LookupString(552512), SubTitles.Item(CompilerShims.RosterHelpers.ListIndex.SelectStaff), 3, Nothing)
+        s = AddStep(LookupString(552512), CompilerShims.RosterHelpers.GetListItemText(CompilerShims.RosterHelpers.ListIndex.SelectStaff), 3, Nothing)
         AddCollectorToStep(s, StaffSelection, DockStyle.Fill)
         AddHandler DirectCast(StaffSelection.ucchkSelStaff, uctGroupCheck).CheckedChanged, AddressOf LoadStaffSel
 
@@ -96,7 +96,7 @@ Partial Public Class frmRGExceptions
         If Sender Is StaffSelection.ucchkSelStaff Then
             ' VB reads this as UpdateNeeded = (IsChecked = False), so an update is flagged only
             ' when the group box is unticked.
-            StaffSelection.UpdateNeeded = StaffSelection.ucchkSelStaff.IsChecked = False
+            StaffSelection.UpdateNeeded = StaffSelection.ucchkSelStaff.Checked = False
             If StaffSelection.UpdateNeeded = True Then
                 ' Unticking hands the staff selector the sites chosen in the first step, so the
                 ' staff list follows the current site choice.
@@ -122,11 +122,11 @@ Partial Public Class frmRGExceptions
 
         ' The site list is passed on only when exactly one site is chosen, and the same test tells
         ' LoadPeriods whether to load periods for that site.
-        If Me.SiteListSelection.SelectedSites = 1 Then
+        If Me.SiteListSelection.SelectedSitesListCount = 1 Then
             Me.DateRangeOrPeriodSelection.SiteList = Me.SiteListSelection.SelectedSitesGarviDexList
         End If
 
-        DateRangeOrPeriodSelection.LoadPeriods(Me.SiteListSelection.SelectedSites = 1)
+        DateRangeOrPeriodSelection.LoadPeriods(Me.SiteListSelection.SelectedSitesListCount = 1)
 
     End Sub
 

@@ -26,8 +26,8 @@ Partial Public Class frmRGExceptions
 
         Dim filterStr As String = ""
         Try
-            filterStr = "Siteid = " & SqlHelper.Sheets(SiteCode)
-            filterStr = filterStr & StringTable.GetMessageText(552846) & SqlHelper.Sheets(SqlHelper.EscapeSql(StaffCode))
+            filterStr = "Siteid = " & SqlHelper.Squote(SiteCode)
+            filterStr = filterStr & StringTable.GetMessageText(552846) & SqlHelper.Squote(SqlHelper.EscapeSql(StaffCode))
             filterStr = filterStr & StringTable.GetMessageText(562512) & Format(ForDate, StringTable.GetMessageText(17108)) & StringTable.GetMessageText(36696)
 
             If chkGroupByPeriod.Checked Then

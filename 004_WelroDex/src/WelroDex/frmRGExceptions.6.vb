@@ -8,10 +8,10 @@ Partial Public Class frmRGExceptions
         Dim s, st, et As String
         s = BaseReportName
         Dim d As Date
-        d = CDate(DateRangeOrPeriodSelection.dtpStartDate.Value)
+        d = CDate(DateRangeOrPeriodSelection.dtpStart.Value)
         ' For example, 5 March 2024 shows as 5-Mar-24.
         st = d.ToString("d-MMM-yy")
-        d = CDate(DateRangeOrPeriodSelection.dtpEndDate.Value)
+        d = CDate(DateRangeOrPeriodSelection.dtpEnd.Value)
         et = d.ToString("d-MMM-yy")
         If rdClockVPaid.Checked Then s += " - All clocked on staff that were not paid"
         If rdRosterVClock.Checked Then s += " - All rostered staff where at least one start or end time is missing"
@@ -86,7 +86,7 @@ Partial Public Class frmRGExceptions
                     Dim kl As List(Of String)
                     kl = syl.Site_LeaveRoles(Me)
 
-                    Grp = syl.Site_Groups(Me)
+                    Grp = syl.Site_Groups_V1(Me)
 
                     GetSitePayGroups(syl, Me)
 

@@ -124,5 +124,9 @@ Partial Public Class frmRGExceptions
     Friend Shared Sub SetColumnGroupBy6(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
     End Sub
+
+    Friend Shared Sub SetFilterRow4(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, FlexGroupControl).FilterRow = value
+    End Sub
 End Class
 End Namespace

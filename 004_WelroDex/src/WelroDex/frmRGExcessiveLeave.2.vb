@@ -28,7 +28,7 @@ Partial Public Class frmRGExcessiveLeave
 
         ' Both a cell edit and a selection change rebuild the leave code list, so it follows the
         ' chosen sites either way.
-        AddHandler _siteSelection.GridView.AfterEdit, AddressOf SiteGridChanged
+        AddHandler _siteSelection.grdSiteList.AfterEdit, AddressOf SiteGridChanged
         AddHandler _siteSelection.GridSelectionChanged, AddressOf SiteGridChanged
     End Sub
 

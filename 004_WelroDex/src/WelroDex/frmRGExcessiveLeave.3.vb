@@ -113,24 +113,24 @@ Partial Public Class frmRGExcessiveLeave : Inherits frmRGBaseReport
         End With
 
         With .addColumn("LeaveDate", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-          .Format = ""
+          .ColumnFormat = ""
         End With
 
         With .addColumn("LeaveStartDateTime", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-          .Format = ""
+          .ColumnFormat = ""
         End With
 
         With .addColumn("LeaveEndDateTime", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-          .Format = ""
+          .ColumnFormat = ""
         End With
 
         With .addColumn("Hours", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
           .NumericAction = clGRidActions.ClColumnProperties.ecolNumericActions.Total
-          .Format = ""
+          .ColumnFormat = ""
         End With
 
         With .addColumn("AccrualBalance", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-          .Format = ""
+          .ColumnFormat = ""
           .WordWrap = True
           .WordWrapColWidth = 100
         End With
@@ -168,11 +168,11 @@ Partial Public Class frmRGExcessiveLeave : Inherits frmRGBaseReport
 
     Dim p As Date
 
-    If rbPayPeriod.Checked Then
-      p = _dateUtils.PayPeriodPeriodEnd(UseDate)
-    ElseIf rbMonth.Checked Then
-      p = _dateUtils.PeriodEndForAny(UseDate)
-    ElseIf rbYear.Checked Then
+    If WeekButton.Checked Then
+      p = _dateUtils.EOWDate(UseDate)
+    ElseIf rdMonth.Checked Then
+      p = _dateUtils.EOMDate(UseDate)
+    ElseIf rdYear.Checked Then
       ' Year roll-up uses 30 June of the leave date's own calendar year, e.g. 3/03/2021 gives
       ' 30/06/2021. The string is parsed using the current culture's date order.
       p = CDate("30/06/" & UseDate.Year.ToString)
@@ -183,6 +183,16 @@ Partial Public Class frmRGExcessiveLeave : Inherits frmRGBaseReport
 
     Return p
 
+  End Function
+
+  ''' <summary>
+  ''' A value left Nothing or empty is stored as DBNull, so the typed columns (dates, hours) stay
+  ''' empty rather than failing the conversion.
+  ''' </summary>
+  Private Shared Function ConvertNullField(ByVal Value As Object) As Object
+    If Value Is Nothing OrElse IsDBNull(Value) Then Return DBNull.Value
+    If TypeOf Value Is String AndAlso CStr(Value) = "" Then Return DBNull.Value
+    Return Value
   End Function
 
   ''' <summary>

@@ -17,14 +17,14 @@ Partial Public Class frmRGExcessiveLeave
             Leave = DirectCast(ThisSite.AdjustForDummysites_FromCentralised(Leave), clLeave)
         End If
         ' The staff list must be loaded before FullStaffName and Items.At look up staff.
-        ThisSite.Site_StaffList_V1()
+        ThisSite.Site_Stafflist()
         ThisSite.SiteName()
         Dim RoleCount As New SortedList(Of String, Single)
         Dim LeaveList As New SortedList(Of String, List(Of clLeave.clLeaveReq))
         For Each Itm As clLeave.Entry In Leave.Items
             Dim thisStaffCode As String = Itm.StaffCode
             ThisSite.FullStaffName(thisStaffCode, rdSurnameFirstName.Checked, Nothing)
-            Dim thisPerson As ObsaTo.Core.StaffListItem = DirectCast(ThisSite.Items.At(thisStaffCode), ObsaTo.Core.StaffListItem)
+            Dim thisPerson As ObsaTo.Core.StaffListItem = DirectCast(ThisSite.StaffRecord(thisStaffCode), ObsaTo.Core.StaffListItem)
             If ThisSite.RestrictDepartments() AndAlso Not ThisSite.AllDepartmentsAccessible() AndAlso Not ThisSite.EmployeeInAllowedDepts(thisPerson) Then Continue For
             ' Terminated staff are kept only when chkShowTerminated is ticked.
             If Not ((thisPerson.TerminationDate.Set And chkShowTerminated.Checked) Or Not thisPerson.TerminationDate.Set) Then Continue For
@@ -91,12 +91,12 @@ Partial Public Class frmRGExcessiveLeave
         For Each StaffRoleDate As String In RoleCount.Keys
             ' A staff/role/period pair is reported only when its count of leave days reaches the
             ' MinDays value.
-            If RoleCount(StaffRoleDate) >= CSng(MinDays.Value) Then
+            If RoleCount(StaffRoleDate) >= CSng(txtOccurance.Value) Then
                 Dim thisStaffCode As String = Split(StaffRoleDate, Chr(44))(0)
                 Dim thisRole As String = Trim(Split(StaffRoleDate, Chr(44))(1))
                 Dim thisPeriod As String = Split(StaffRoleDate, Chr(44))(2)
                 Dim staffName As String = ThisSite.FullStaffName(thisStaffCode, rdSurnameFirstName.Checked, Nothing)
-                Dim thisPerson As ObsaTo.Core.StaffListItem = DirectCast(ThisSite.Items.At(thisStaffCode), ObsaTo.Core.StaffListItem)
+                Dim thisPerson As ObsaTo.Core.StaffListItem = DirectCast(ThisSite.StaffRecord(thisStaffCode), ObsaTo.Core.StaffListItem)
                 If Not ThisSite.RestrictDepartments() OrElse ThisSite.AllDepartmentsAccessible() OrElse ThisSite.EmployeeInAllowedDepts(thisPerson) Then
                     Dim thisThisDept As String = ""
                     ' Only the first department is shown. It stays empty if the person has none at
@@ -130,7 +130,7 @@ Partial Public Class frmRGExcessiveLeave
                                     ' thisRole. The per-day hours can therefore include other
                                     ' selected roles.
                                     totalMins = CSng(totalMins + dblLength)
-                                    If ChkSplitShifts.Checked Then
+                                    If chkShowShifts.Checked Then
                                         If spltRole = thisRole Then
                                             AddRow(ThisSite.SiteName(), staffName, thisPerson.PayGroup, thisThisDept, Trim(thisRole), thisPayGroup, units, thisPeriod, thisdate, spltStart, spltEnd, dblLength / 60, thisStaffCode, ThisSite.SiteCode)
                                         End If
@@ -138,7 +138,7 @@ Partial Public Class frmRGExcessiveLeave
                                 Next
                                 ' A per-day row is written only if the day has at least one split
                                 ' of thisRole.
-                                If Not ChkSplitShifts.Checked And thissplitlic Then
+                                If Not chkShowShifts.Checked And thissplitlic Then
                                     ' The start comes from the first split and the finish from the
                                     ' last. With splits 9:00-12:00 and 13:00-17:00, the row shows
                                     ' 9:00-17:00 but 7 hours, because the hours come from

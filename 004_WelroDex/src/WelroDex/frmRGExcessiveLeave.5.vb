@@ -21,11 +21,11 @@ Namespace WelroDex
 
             If SplitSites Then
                 For I As Integer = 0 To Rosters.Count - 1
-                    Rosters(I) = ThisSite.AdjustForDummySitesFromCentralised(Rosters(I))
+                    Rosters(I) = ThisSite.AdjustForDummysites_FromCentralised(Rosters(I))
                 Next
             End If
 
-            ThisSite.SiteStaffList()
+            ThisSite.Site_Stafflist()
             ThisSite.SiteName()
 
             Dim ExceedTotalDic As New SortedList(Of String, Single)
@@ -60,7 +60,7 @@ Namespace WelroDex
             For Each ThisRoster As Roster In Rosters
 
                 For DayIndex As Integer = 0 To ThisRoster.Days.Count - 1
-                    StartDate = ThisRoster.FromDate
+                    StartDate = ThisRoster.StartDate
                     ShiftDate = StartDate.AddDays(DayIndex)
 
                     If ThisRoster.Days.Items.ContainsKey(ShiftDate) Then
@@ -73,9 +73,9 @@ Namespace WelroDex
                             StaffCode = Shift.StaffCode
 
                             ThisSite.FullStaffName(StaffCode, rdSurnameFirstName.Checked, Nothing)
-                            Staff = ThisSite.CachedStaffListRecord(StaffCode)
+                            Staff = ThisSite.StaffRecord(StaffCode)
 
-                            If Not ThisSite.RestrictDepartments() OrElse ThisSite.AllDepartmentsAccessible() OrElse ThisSite.IsEmployeeInAllowedDepts(Staff) Then
+                            If Not ThisSite.RestrictDepartments() OrElse ThisSite.AllDepartmentsAccessible() OrElse ThisSite.EmployeeInAllowedDepts(Staff) Then
 
                                 If (Staff.TerminationDate.Set And chkShowTerminated.Checked) Or Not Staff.TerminationDate.Set Then
 
@@ -161,9 +161,9 @@ Namespace WelroDex
                     BuiltDate = Split(ExceedKey, "|")(2)
 
                     StaffName = ThisSite.FullStaffName(StaffCode, rdSurnameFirstName.Checked, Nothing)
-                    Staff = ThisSite.CachedStaffListRecord(StaffCode)
+                    Staff = ThisSite.StaffRecord(StaffCode)
 
-                    If Not ThisSite.RestrictDepartments() OrElse ThisSite.AllDepartmentsAccessible() OrElse ThisSite.IsEmployeeInAllowedDepts(Staff) Then
+                    If Not ThisSite.RestrictDepartments() OrElse ThisSite.AllDepartmentsAccessible() OrElse ThisSite.EmployeeInAllowedDepts(Staff) Then
 
                         Department = ""
                         ' Uses only the first department on the staff member's site record, or an

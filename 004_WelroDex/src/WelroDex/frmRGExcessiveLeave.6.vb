@@ -11,7 +11,7 @@ Partial Public Class frmRGExcessiveLeave
         Dim StaffLeaveDays As SortedList(Of String, SortedList(Of Date, ObsaTo.Core.Timesheet.Shift))
 
         ThisSite.Site_StaffList()
-        TimeSheets = ThisSite.Site_ListOfTimeSheets(Me, DTPicker1Start.Value, dtpEndDate.Value, False, False, False)
+        TimeSheets = ThisSite.Site_ListOfTimeSheets(Me, dtpStartDate.Value, dtpEndDate.Value, False, False, False)
 
         If _siteSelection.chkReportAsSubsites.Checked Then
             AdjustSites = _comodFiles.GarviDex.PrintSubSitesSeperatelty
@@ -28,7 +28,7 @@ Partial Public Class frmRGExcessiveLeave
 
         If AdjustSites Then
             For c As Integer = 0 To TimeSheets.Count - 1
-                TimeSheets(c) = ThisSite.AdjustForDummySitesFromCentralised(TimeSheets(c))
+                TimeSheets(c) = ThisSite.AdjustForDummysites_FromCentralised(TimeSheets(c))
             Next
         End If
 
@@ -62,7 +62,7 @@ Partial Public Class frmRGExcessiveLeave
 
                         If ThisSite.RestrictDepartments() Then
                             If Not ThisSite.AllDepartmentsAccessible() Then
-                                If Not ThisSite.EmployeeInAllowedDepartments(staff) Then Continue For
+                                If Not ThisSite.EmployeeInAllowedDepts(staff) Then Continue For
                             End If
                         End If
 
@@ -146,7 +146,7 @@ Partial Public Class frmRGExcessiveLeave
 
             ' The limit is inclusive. With a limit of 3, a count of 3 is reported and a count of 2
             ' is not.
-            If LeaveCounts(LeaveKey) < CSng(nud_ExcessiveLeaveBank.Value) Then Continue For
+            If LeaveCounts(LeaveKey) < CSng(txtOccurance.Value) Then Continue For
 
             Dim StaffCode As String = Split(LeaveKey, "~", -1, CompareMethod.Binary)(0)
             Dim Role As String = Split(LeaveKey, "~", -1, CompareMethod.Binary)(1)
@@ -168,7 +168,7 @@ Partial Public Class frmRGExcessiveLeave
 
             If ThisSite.RestrictDepartments() Then
                 If Not ThisSite.AllDepartmentsAccessible() Then
-                    If Not ThisSite.EmployeeInAllowedDepartments(staff) Then Continue For
+                    If Not ThisSite.EmployeeInAllowedDepts(staff) Then Continue For
                 End If
             End If
 
@@ -201,7 +201,7 @@ Partial Public Class frmRGExcessiveLeave
                             ' leave roles on that day, not only this role.
                             TotalLeave = CSng(TotalLeave + WorkedMinutes)
 
-                            If ChkAllLeave.Checked Then
+                            If chkShowShifts.Checked Then
                                 If SplitRole = Role Then
                                     AddRow(ThisSite.SiteName(), FullName, staff.PayGroup, _PayGroup, Role, tmpRole, tmpBalance, PeriodText,
                                            myStartDate, StartTime, FinishTime, WorkedMinutes / 60,
@@ -213,7 +213,7 @@ Partial Public Class frmRGExcessiveLeave
 
                         ' A summary row is written only for days that include this role. It runs
                         ' from the first split's start to the last split's finish.
-                        If Not ChkAllLeave.Checked And RoleFound Then
+                        If Not chkShowShifts.Checked And RoleFound Then
                             Dim splte As ObsaTo.Core.Timesheet.Split = StaffLeaveDays(StaffCode)(LeaveDate).Splits(0)
                             Dim splLast As ObsaTo.Core.Timesheet.Split = StaffLeaveDays(StaffCode)(LeaveDate).Splits(StaffLeaveDays(StaffCode)(LeaveDate).Splits.Count - 1)
                             Dim Lv_Start As New TimeSpan(splte.StartTime.Hour, splte.StartTime.Minute, 0)

@@ -46,6 +46,8 @@ Partial Public Class frmRGExcessiveLeave
 
     Private sFullLeave As String
     Private _reportTitle As String
+    ' The strings the report reads by name come from the program's resources.
+    Private ReadOnly RM As System.Resources.ResourceManager = My.Resources.ResourceManager
     Private _dateUtils As Utils
 
     Private _siteSelection As frmRGSiteListSelection

@@ -104,7 +104,7 @@ Partial Public Class frmRGLeaveReport
     End Sub
 
     Public Sub LoadStaff()
-        If _staffSelection.UctGroupCheck1(False) Then _staffSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
+        If _staffSelection.ucchkSelStaff(False) Then _staffSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
     End Sub
 
     Public Sub LoadPeriods()

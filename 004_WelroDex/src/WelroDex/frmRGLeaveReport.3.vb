@@ -54,11 +54,11 @@ Partial Public Class frmRGLeaveReport
 
         Sql = ""
 
-        sPeriodDate = _dateRangeSelection.dtpStartDate.Value
+        sPeriodDate = _dateRangeSelection.dtpStart.Value
 
         sStart = sPeriodDate.ToString(StringTable.StringTable.GetMessageText(17108))
 
-        sPeriodDate = _dateRangeSelection.dtpEndDate.Value
+        sPeriodDate = _dateRangeSelection.dtpEnd.Value
 
         sEnd = sPeriodDate.ToString(StringTable.StringTable.GetMessageText(17108))
 
@@ -120,8 +120,8 @@ Partial Public Class frmRGLeaveReport
         Sql = StringTable.StringTable.GetMessageText(553576)
         ' The date bounds are quoted, but the site and department lists are appended as MakeSel
         ' returns them.
-        Sql = Sql & StringTable.StringTable.GetMessageText(554324) & myUtils.QuoteString(sStart)
-        Sql = Sql & StringTable.StringTable.GetMessageText(554360) & myUtils.QuoteString(sEnd)
+        Sql = Sql & StringTable.StringTable.GetMessageText(554324) & myUtils.Squote(sStart)
+        Sql = Sql & StringTable.StringTable.GetMessageText(554360) & myUtils.Squote(sEnd)
         Sql = Sql & StringTable.StringTable.GetMessageText(554392) & SiteSelString
 
         If DepartmentsList.Count > 0 Then
@@ -141,7 +141,7 @@ Partial Public Class frmRGLeaveReport
 
                     thissitefile = CompilerShims.RosterHelpers.GetSiteFiles(Me, BookingSiteId, thisGarviDex, thisAccess)
 
-                    StaffList = thissitefile.GetStaffList
+                    StaffList = thissitefile.Site_Stafflist
 
                     ' This is worked out again for every booking row. A centralised payroll bureau
                     ' location forces it on whatever the checkbox says.
@@ -173,14 +173,14 @@ Partial Public Class frmRGLeaveReport
                             ' Bookings for staff outside the allowed departments are skipped only
                             ' when the filter is enabled, the site is restricted and not every
                             ' department is accessible.
-                            If thissitefile.DepartmentRestriction And Not thissitefile.AllDepartmentsAccessible() Then
-                                If Not thissitefile.IsEmployeeInAllowedDepartments(StaffListitem) Then
+                            If thissitefile.RestrictDepartments And Not thissitefile.AllDepartmentsAccessible() Then
+                                If Not thissitefile.EmployeeInAllowedDepts(StaffListitem) Then
                                     Continue For
                                 End If
                             End If
                         End If
 
-                        SiteName = thissitefile.GetSiteName
+                        SiteName = thissitefile.SiteName
 
                         StaffName = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(BookingSiteId, StaffListitem, rbSurnameFirst.Checked, False, False, False, False, False, False, False)
 

@@ -20,7 +20,7 @@ Partial Public Class frmRGLeaveReport
         TSL = New clLeave   'initialise it
         PayerSiteGroups = _staffSelection.SelectedStaff
         PayerSiteNoOfStaff = New SortedList(Of String, String)
-        ThisContract = ThisSiteInfo.GetUserSettingsProperty
+        ThisContract = ThisSiteInfo.Site_UserSettings
 
         If IsNumeric(SiteCode) Then
             Try
@@ -33,7 +33,7 @@ Partial Public Class frmRGLeaveReport
 
                 If _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then AdjustForBureau = True
 
-                If AdjustForBureau Then TSL = ThisSiteInfo.AdjustForCentralisedDummySites(TSL)
+                If AdjustForBureau Then TSL = ThisSiteInfo.AdjustForDummysites_FromCentralised(TSL)
 
                 For Each ThisEntry As clLeave.Entry In TSL.Items
                     Dim ThisStaffCode As String = ""
@@ -104,7 +104,7 @@ Partial Public Class frmRGLeaveReport
                     Next
                 Next
 
-                Dim SiteName As String = ThisSiteInfo.Site_Name
+                Dim SiteName As String = ThisSiteInfo.SiteName
 
                 ' SortedList orders keys as text, so rows are added by staff code, then date text,
                 ' then department and role.
@@ -118,9 +118,9 @@ Partial Public Class frmRGLeaveReport
                     ' one CDate can parse back.
                     Dim TheDate As String = Key.Split("~"c)(1)
                     Dim ThisStaffItem As StaffListItem = Nothing
-                    Dim StaffIndex As Integer = ThisSiteInfo.Site_Stafflist().FindStaffIndex(StaffCode, True)
+                    Dim StaffIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(ThisSiteInfo.Site_Stafflist(), StaffCode, True)
 
-                    ThisSiteInfo.Site_Groups(Me).At(Now)
+                    ThisSiteInfo.Site_Groups_V1(Me).At(Now)
 
                     Dim ReqIdText As String = ""
                     If PayerSiteNoOfStaff.ContainsKey(Key) Then ReqIdText = PayerSiteNoOfStaff.Item(Key)
@@ -129,7 +129,7 @@ Partial Public Class frmRGLeaveReport
                     If StaffIndex >= 0 Then
                         ThisStaffItem = ThisSiteInfo.Site_Stafflist().Items(StaffIndex)
 
-                        If Not ThisSiteInfo.RestrictToDepartments OrElse ThisSiteInfo.AllDepartmentsAllowed OrElse ThisSiteInfo.EmployeeInAllowedDepts(ThisStaffItem) Then
+                        If Not ThisSiteInfo.RestrictDepartments OrElse ThisSiteInfo.AllDepartmentsAccessible OrElse ThisSiteInfo.EmployeeInAllowedDepts(ThisStaffItem) Then
                             Dim ThisStaffName As String = modAPIStaffListItem.FullName(SiteCode, ThisStaffItem, rdSurnameFirstName.Checked, False, False, False, False, False, False, False)
 
                             For Each ThisSplit As clLeave.clSplit In PayerSiteGroupsWithSiteNames.Values(k)

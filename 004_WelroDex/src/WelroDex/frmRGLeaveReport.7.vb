@@ -54,7 +54,7 @@ Partial Public Class frmRGLeaveReport
         ' The group list is swapped for this site's groups and restored at the end, so callers see
         ' their own groups again after the report.
         nSave = _comodMain.Clone(Of clGroups)(_comodFiles.Groups)
-        _comodFiles.Groups = ThisInfo.GroupsForSite(Me)
+        _comodFiles.Groups = ThisInfo.Site_Groups_V1(Me)
         CompilerShims.RosterHelpers.TryLoadAccount(SiteCode)
 
         nSplitList = New SortedList(Of String, List(Of Timesheet.Split))
@@ -149,9 +149,9 @@ Partial Public Class frmRGLeaveReport
             nDeptCode = nListKey.Split("~"c)(2)
             nRoleCode = nListKey.Split("~"c)(3)
             ' Staff codes not found in the site's staff list produce no rows.
-            nSI = FindStaffIndex(ThisInfo.StaffList, nStaffCode, True)
+            nSI = FindStaffIndex(ThisInfo.Site_Stafflist, nStaffCode, True)
             If nSI >= 0 Then
-                nSt = ThisInfo.StaffList.Items(nSI)
+                nSt = ThisInfo.Site_Stafflist.Items(nSI)
                 If Not CheckDepartmentRestriction(ThisInfo) OrElse AreAllDepartmentsAccessible6(ThisInfo) OrElse IsEmployeeInAllowedDepartments(ThisInfo, nSt) Then
                     nName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(SiteCode, nSt, rdSurnameFirstName.Checked, False, False, False, False, False, False, False)
                     nSiteName = CStr(GetSiteName(ThisInfo))

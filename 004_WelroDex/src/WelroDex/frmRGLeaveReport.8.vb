@@ -39,7 +39,7 @@ Partial Public Class frmRGLeaveReport
         ' These are snapshots of the shared settings and access, taken before the per-site
         ' loading, and are put back at the end of the method.
         savedSettings = _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
-        savedAccess = CType(_comodFiles.Access.Clone(), clAccess)
+        savedAccess = CType(_comodMain.Clone(_comodFiles.Access), clAccess)
 
         Me.ShowTotalsAtTop = True
 
@@ -252,7 +252,7 @@ Partial Public Class frmRGLeaveReport
         ' A clone is assigned while the title is refreshed, and then the saved instance itself is
         ' put back.
         _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(savedSettings)
-        _comodFiles.Access = CType(savedAccess.Clone(), clAccess)
+        _comodFiles.Access = CType(_comodMain.Clone(savedAccess), clAccess)
         TitleValuesChanged(Nothing, Nothing)
         _comodFiles.GarviDex = savedSettings
 

@@ -15,10 +15,10 @@ Partial Public Class frmRGMultiSiteTimeSheet
     Dim ColumnP As String
     Dim SelectedRowCollection As DataRow()
     Application.DoEvents()
-    DateFilter = "Sitecode=" & LookupHelper.QuoteSingle(SiteCode) & " and StaffCode=" & LookupHelper.QuoteSingle(LookupHelper.EscapeSqlValue(StaffCode))
+    DateFilter = "Sitecode=" & LookupHelper.Squote(SiteCode) & " and StaffCode=" & LookupHelper.Squote(LookupHelper.EscapeSql(StaffCode))
     ' With departments on, one staff member gets a separate row for each department.
     If chkIncDept.Checked Then
-      DateFilter = DateFilter & " and Department=" & LookupHelper.QuoteSingle(Department)
+      DateFilter = DateFilter & " and Department=" & LookupHelper.Squote(Department)
     End If
     ' The passed TSPeriod is replaced, so Timeperiod always has this "dd/MM/yyyy - dd/MM/yyyy"
     ' form that the filter below matches.

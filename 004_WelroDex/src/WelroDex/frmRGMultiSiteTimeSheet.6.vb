@@ -128,8 +128,8 @@ Partial Public Class frmRGMultiSiteTimeSheet
         SiteList = New SortedList(Of String, clsSiteFiles)
 
         'Set the Current Bounds of the Data
-        FromDate = DateRangeOrPeriodSelection.dtpStartDate.Value.Date
-        ToDate = DateRangeOrPeriodSelection.dtpEndDate.Value.Date
+        FromDate = DateRangeOrPeriodSelection.dtpStart.Value.Date
+        ToDate = DateRangeOrPeriodSelection.dtpEnd.Value.Date
 
         SelectedStaffList = StaffSelection.SelectedStaff
         ShowDepartments = False

@@ -60,7 +60,7 @@ Public Class frmRGPublishedChangeAuditByEmployee
     Public Sub LoadPeriods()
         ' Period selection is offered only when exactly one site is selected, since it needs that
         ' site's settings.
-        If SitesSelList.SelectedSites(False) <> 1 Then
+        If SitesSelList.SelectedSitesListCount(False) <> 1 Then
             SrPeriodSel.ShowPeriodSel = False
         Else
             SrPeriodSel.ShowPeriodSel = True
@@ -127,7 +127,7 @@ Public Class frmRGPublishedChangeAuditByEmployee
     Private Function GetSiteSelList() As String
         Dim tmpStr As String
         tmpStr = ""
-        Dim Tot As Integer = SitesSelList.SelectedSites(False) - 1
+        Dim Tot As Integer = SitesSelList.SelectedSitesListCount(False) - 1
         Dim ctr As Integer = 0
         Dim Site As String
         While ctr <= Tot
@@ -197,7 +197,7 @@ Public Class frmRGPublishedChangeAuditByEmployee
 
         Select Case TabIndex
             Case 0
-                If SitesSelList.SelectedSites(False) = 0 Then
+                If SitesSelList.SelectedSitesListCount(False) = 0 Then
                     ErrList.Add("Please select at least one site.")
                     ValidInfo = False
                 End If

@@ -81,7 +81,7 @@ Partial Public Class frmRGReallocatedHours
         dteEndRow = dteEnd
 
         siteDictionary = _siteListSelection.SelectedSitesList(False)
-        intSelectedSiteCount = _siteListSelection.SelectedSitesCount(False)
+        intSelectedSiteCount = _siteListSelection.SelectedSitesListCount(False)
 
         'COLLECT THE PAY COLUMNS OF ALL SELECTED SITES
         For t = 0 To intSelectedSiteCount - 1

@@ -82,7 +82,7 @@ Partial Public Class frmRGReallocatedHours
 
         Me.DoNotDatabind = True
 
-        _siteListSelection.grdStaffGroups.Visible = False
+        _siteListSelection.ucbyTS.Visible = False
 
     End Sub
 
@@ -133,13 +133,13 @@ Partial Public Class frmRGReallocatedHours
     Public Sub CentralTSDateChange(ByVal Sender As System.Object, ByVal e As System.EventArgs)
         'If form is kicked off and no staff groups selected there's no timeframes so no point in coming in
 
-        If Not _siteListSelection.grdStaffGroups(False) Then
+        If Not _siteListSelection.ucbyTS(False) Then
             Exit Sub
         End If
-        _dateRangeSelection._dtpEndDate.Value = _siteListSelection.dtTsEndDate.Value
+        _dateRangeSelection.dtpEnd.Value = _siteListSelection.dtTsEndDate.Value
         ' The start is set 13 days before the end date, so the range covers 14 days inclusive: an
         ' end date on the 28th gives a start on the 15th.
-        _dateRangeSelection._dtpStartDate.Value = _dateRangeSelection.dtpEnd.Value.AddDays(-13)
+        _dateRangeSelection.dtpStart.Value = _dateRangeSelection.dtpEnd.Value.AddDays(-13)
 
     End Sub
 
@@ -393,5 +393,33 @@ Partial Public Class frmRGReallocatedHours
     Friend Shared Function GetColumnCount2(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of ObsaTo.Core.PayGroup.Column)).Count
     End Function
+
+    Friend Shared Sub SetFilterRow13(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, FlexGroupControl).FilterRow = value
+    End Sub
+
+    Friend Shared Function GetDayEntry(ByVal days As Object, ByVal day As Date) As Object
+        Return DirectCast(days, ObsaTo.Core.Timesheet.DayList)(day)
+    End Function
+
+    Friend Shared Function ConvertToPrintingStaff(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Function ResolveType(ByVal handle As RuntimeTypeHandle) As Type
+        Return Type.GetTypeFromHandle(handle)
+    End Function
+
+    Friend Shared Function GetSubmittedRowCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Sub SetFixedRows(ByVal rows As Object, ByVal value As Integer)
+        DirectCast(rows, C1.Win.C1FlexGrid.RowCollection).Fixed = value
+    End Sub
 End Class
 End Namespace

@@ -20,7 +20,7 @@ Partial Public Class frmRGReallocatedHours
                 If _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                     ' An empty site choice is an error only while the grid is visible, so a hidden
                     ' grid never blocks the tab.
-                    If IsControlVisible(GetSiteListGrid(_siteListSelection)) AndAlso Not _siteListSelection.SitesSelected(False) Then
+                    If IsControlVisible(GetSiteListGrid(_siteListSelection)) AndAlso _siteListSelection.SelectedSitesListCount(False) = 0 Then
                         lst.Add(StringTable.StringTable.GetMessageText(576556))
                     End If
 

@@ -60,7 +60,7 @@ Public Class frmRGRoleSelection
             Dim slSelectedRolesOrGroups As New List(Of String)
 
             ' Gives an empty list while the group check is off.
-            If ucchkSelRole.GetItemCheck = True Then
+            If ucchkSelRole.Checked = True Then
                 ' Row 0 is the header; node rows are skipped and repeated names are added once.
                 For i As Integer = 1 To grdRole.Rows.Count - 1
                     If grdRole.Rows(i).IsNode = False Then
@@ -112,7 +112,7 @@ Public Class frmRGRoleSelection
 
                 Dim bHasData As Boolean = False
 
-                If ucchkSelRole.GetItemCheck = True Then
+                If ucchkSelRole.Checked = True Then
 
                     UpdateNeeded = False
 
@@ -238,7 +238,7 @@ Public Class frmRGRoleSelection
     ''' change it.
     ''' </summary>
     Private Sub ucchkSelRole_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ucchkSelRole.CheckedChanged
-        If ucchkSelRole.GetItemCheck = True Then
+        If ucchkSelRole.Checked = True Then
             RaiseEvent RefreshSiteList()
             If UpdateNeeded Then
                 Dim formProgress As New ProgressDlg("Retrieving All Dept and Groups associated with the Selected Sites...", AddressOf LoadRole, True)

@@ -17,7 +17,7 @@ Partial Public Class frmRGRosterPrint
 
         AddHandler _siteListSelection.GridSelectionChanged, AddressOf SiteGridChanged
 
-        _dateRangeSelection.CheckOneOnly = True
+        _dateRangeSelection.SinglePeriodSelect = True
 
         ' Period selection is hidden when this location is the bureau for centralised payroll.
         If _comodFiles.GarviDex.CentralisedPayrollBureau = True And _comodFiles.GarviDex.ThisLocationIsPayrollBureau = True Then
@@ -26,7 +26,7 @@ Partial Public Class frmRGRosterPrint
             _dateRangeSelection.ShowPeriodSel = True
         End If
 
-        _dateRangeSelection.ShowType = True
+        _dateRangeSelection.ShowDateSel = True
 
         N = AddStep("Period", "Selection", 1, Nothing)
         AddCollectorToStep(N, _dateRangeSelection, DockStyle.Fill)
@@ -41,18 +41,18 @@ Partial Public Class frmRGRosterPrint
 
         AddHandler _staffSelection.ucchkSelStaff.CheckedChanged, AddressOf LoadStaffSel
 
-        AddHandler _deptSelection.chkSel.CheckedChanged, AddressOf LoadDepts
+        AddHandler _deptSelection.ucchkSelDept.CheckedChanged, AddressOf LoadDepts
 
         AddHandler ReportReady, AddressOf FixHeadings
     End Sub
 
     Public Sub LoadDepts(ByVal Sender As Object, ByVal e As System.EventArgs)
         ' Any other sender unchecks the box, so the department list has to be loaded again.
-        If Not Sender Is _deptSelection.chkSel Then
-            _deptSelection.chkSel.Checked = False
+        If Not Sender Is _deptSelection.ucchkSelDept Then
+            _deptSelection.ucchkSelDept.Checked = False
             Exit Sub
         End If
-        _deptSelection.UpdateNeeded = _deptSelection.chkSel.Checked
+        _deptSelection.UpdateNeeded = _deptSelection.ucchkSelDept.Checked
         If _deptSelection.UpdateNeeded = True Then
 
             _deptSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
@@ -76,7 +76,7 @@ Partial Public Class frmRGRosterPrint
 
         Select Case TabIndex
             Case 0
-                If _siteListSelection.GridSiteManager.RowsInList = 0 Then
+                If _siteListSelection.SelectedSitesListCount(False) = 0 Then
                     C.Add("Please select at least one site")
                     ValidInfo = False
                 End If
@@ -108,9 +108,9 @@ Partial Public Class frmRGRosterPrint
 
     Public Sub SiteGridChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         ' With more than one site the period picker is hidden and only the date range can be used.
-        If _siteListSelection.GridSiteManager.RowsInList > 1 Then
+        If _siteListSelection.SelectedSitesListCount(False) > 1 Then
             _dateRangeSelection.ShowPeriodSel = False
-            _dateRangeSelection.ShowType = True
+            _dateRangeSelection.ShowDateSel = True
         Else
             _dateRangeSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
             _dateRangeSelection.ShowPeriodSel = True
@@ -143,8 +143,8 @@ Partial Public Class frmRGRosterPrint
             RowStart = FromTime.ToString("HH:mmtt").ToLower & " - REQ"
         End If
 
-        thed = "SiteCode=" & _utilities.SingleQuote(SiteCode)
-        thed = thed & " AND StaffCode=" & _utilities.SingleQuote(StaffCode)
+        thed = "SiteCode=" & _utilities.Squote(SiteCode)
+        thed = thed & " AND StaffCode=" & _utilities.Squote(StaffCode)
         ' The Date column is typed Date, so the filter compares against a date literal, not the "d
         ' MMM yyyy" column label.
         thed = thed & " AND Date='" & Format(Rosterstart, "MMM dd, yyyy") & "'"

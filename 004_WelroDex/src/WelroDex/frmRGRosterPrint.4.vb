@@ -97,7 +97,7 @@ Partial Public Class frmRGRosterPrint
         For siteIndex = 0 To siteCount
             siteCode = _siteListSelection.SelectedSitesList(True).Keys(siteIndex)
             ShowProgress(siteIndex + 1, _siteListSelection(False), StringResources2.StringTable.GetMessageText(551822))
-            siteFiles = SiteFileFactory.RosterHelpers.GetSiteFiles(Me, siteCode, lochSettings, access)
+            siteFiles = CompilerShims.RosterHelpers.GetSiteFiles(Me, siteCode, lochSettings, access)
 
             If IsValidText(siteCode) Then
                 rosters = siteFiles.Site_ListOfRosters(Me, dateFrom, dateTo)
@@ -282,7 +282,7 @@ Partial Public Class frmRGRosterPrint
             End If
 
             ' The form is unlocked after every site, including sites whose code is not valid text.
-            SiteFileFactory.RosterHelpers.UnlockForm(Nothing, userName, True, False)
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, userName, True, False)
         Next
 
         _comodLockForm.ForceReEnableControls(Nothing)
@@ -330,7 +330,7 @@ Partial Public Class frmRGRosterPrint
 
         ' The unlock is repeated after the grid setup, so the form ends unlocked even when there
         ' are no sites.
-        SiteFileFactory.RosterHelpers.UnlockForm(Nothing, userName, True, False)
+        CompilerShims.RosterHelpers.UnlockForm(Nothing, userName, True, False)
         _comodFiles.GarviDex = lochSettings
         _comodFiles.Access = access
         Return _rosterTable

@@ -291,5 +291,9 @@ Partial Public Class frmRGRosterPrint
     Friend Shared Sub SetFilterRow14(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
+
+    Friend Shared Function GetRosterStart(ByVal roster As Object) As Date
+        Return DirectCast(roster, ObsaTo.Core.Roster).StartDate
+    End Function
 End Class
 End Namespace

@@ -78,7 +78,7 @@ Public Class frmRGRosteredHours
         Index = TabIndex
 
         If Index = 0 Then
-            If SRSites.CurrentItemCount(False) = 0 Then
+            If SRSites.SelectedSitesListCount(False) = 0 Then
                 ErrorList.Add("No Selected Sites")
                 ValidTabInfo = False
             End If
@@ -113,7 +113,7 @@ Public Class frmRGRosteredHours
     ''' uses that site's list.
     ''' </summary>
     Public Sub SiteGridChanged(ByVal sender As Object, ByVal e As EventArgs)
-        If SRSites.CurrentItemCount(False) > 1 Then
+        If SRSites.SelectedSitesListCount(False) > 1 Then
             SRPeriodSel.ShowPeriodSel = False
             SRPeriodSel.ShowDateSel = True
         Else
@@ -299,9 +299,9 @@ Public Class frmRGRosteredHours
 
             ' Site codes are read by position, so SelectedSitesList(True) must hold at least
             ' CurrentItemCount(False) keys.
-            For SiteLoop = 0 To SRSites.CurrentItemCount(False) - 1
+            For SiteLoop = 0 To SRSites.SelectedSitesListCount(False) - 1
                 siteCode = SRSites.SelectedSitesList(True).Keys.Item(SiteLoop)
-                ShowProgress(SiteLoop + 1, SRSites.CurrentItemCount(False), "Loading Roster Date...this may take few minutes depends on no of sites")
+                ShowProgress(SiteLoop + 1, SRSites.SelectedSitesListCount(False), "Loading Roster Date...this may take few minutes depends on no of sites")
 
                 SiteRosters = RosterHelpers.GetSiteFiles(Me, siteCode, SavedGarviDex, NewestestCentralAccess)
 

@@ -16,20 +16,20 @@ Partial Public Class frmRGSalesAndWages
         StepNum = AddStep("Period", "Select Period to Analyse", 1, ReportTab)
         _dateRangeSelection = New frmRGDateRangeOrPeriodSelection(frmRGDateRangeOrPeriodSelection.ePeriodSource.Roster, Nothing, False)
         _dateRangeSelection.Dock = DockStyle.Fill
-        _siteListSelection.SiteGrid.AllowEditing = False
+        _siteListSelection.grdSiteList.AllowEditing = False
         AddHandler _siteListSelection.GridSelectionChanged, AddressOf SiteGridChanged
-        _dateRangeSelection.ShowDateDisplay = True
+        _dateRangeSelection.ShowDateSel = True
         ' A payroll bureau in a centralised setup can pick dates only, never a pay period.
         If _comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
-            _dateRangeSelection.PeriodSelectionEnabled = False
-            _dateRangeSelection.DateRangeEnabled = True
+            _dateRangeSelection.ShowPeriodSel = False
+            _dateRangeSelection.ShowDateSel = True
         Else
-            _dateRangeSelection.PeriodSelectionEnabled = True
-            _dateRangeSelection.DateRangeEnabled = True
+            _dateRangeSelection.ShowPeriodSel = True
+            _dateRangeSelection.ShowDateSel = True
         End If
         StepNum = AddStep("Date List", StringTable.StringTable.GetMessageText(580226), 2, Nothing)
         AddCollectorToStep(StepNum, _dateRangeSelection, DockStyle.Fill)
-        _dateRangeSelection.PeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Day
+        _dateRangeSelection.DatePeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Day
         AddHandler _siteListSelection.GridSelectionChanged, AddressOf SiteGridChanged
         AddHandler GridLoaded, AddressOf awj
     End Sub
@@ -129,11 +129,11 @@ Partial Public Class frmRGSalesAndWages
         ' With more than one site, pay periods cannot be chosen and only a date range is offered.
         ' With one site or none, the site list is handed over so periods can be listed for it.
         If _siteListSelection(False) > 1 Then
-            _dateRangeSelection.PeriodSelectionEnabled = False
-            _dateRangeSelection.DateRangeEnabled = True
+            _dateRangeSelection.ShowPeriodSel = False
+            _dateRangeSelection.ShowDateSel = True
         Else
             _dateRangeSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
-            _dateRangeSelection.PeriodSelectionEnabled = True
+            _dateRangeSelection.ShowPeriodSel = True
         End If
     End Sub
     '==============================================================================

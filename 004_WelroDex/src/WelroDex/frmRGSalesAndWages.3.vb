@@ -133,7 +133,7 @@ Partial Public Class frmRGSalesAndWages
         Dept = Dept.Trim()
         RowName = RowName.Trim()
 
-        RowSearch = "Sitename = " + _reportHelper.Squote(_reportHelper.EscapeSqlText(Sitename))
+        RowSearch = "Sitename = " + _reportHelper.Squote(_reportHelper.EscapeSql(Sitename))
         RowSearch = RowSearch + " and Dept = " + _reportHelper.Squote(Dept)
         RowSearch = RowSearch + " and RowName = " + _reportHelper.Squote(RowName)
         ' RowNumber keeps rows with the same names but a different row type apart.

@@ -17,8 +17,8 @@ Partial Public Class frmRGSalesAndWages : Inherits frmRGBaseReport
         Dim sTitle As String
 
         sTitle = BaseReportName
-        sStart = _dateRangeSelection.dtpStart.Value.ToString(gcDateFormat)
-        sEnd = _dateRangeSelection.dtpEnd.Value.ToString(gcDateFormat)
+        sStart = _dateRangeSelection.dtpStart.Value.ToString(Utils.MyDateFormat)
+        sEnd = _dateRangeSelection.dtpEnd.Value.ToString(Utils.MyDateFormat)
         ' The date range goes on a second line under the report name.
         sTitle &= vbCrLf & "Between " & sStart & " And " & sEnd
 

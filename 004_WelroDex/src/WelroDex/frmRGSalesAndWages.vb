@@ -204,5 +204,9 @@ Partial Public Class frmRGSalesAndWages
     Friend Shared Sub SetRecordSiteCode(ByVal target As Object, ByVal value As Object)
         DirectCast(target, Roster2.RosterRecord).SiteCode = DirectCast(value, Object)
     End Sub
+
+    Friend Shared Sub SetFilterRow16(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, FlexGroupControl).FilterRow = value
+    End Sub
 End Class
 End Namespace

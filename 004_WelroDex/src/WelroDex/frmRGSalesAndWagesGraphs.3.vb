@@ -14,21 +14,21 @@ Partial Public Class frmRGSalesAndWagesGraphs
         _dateRangeSelection.Dock = DockStyle.Fill
         _siteSelection.chkReportAsSubsites.Visible = False
         AddHandler _siteSelection.GridSelectionChanged, AddressOf SiteGridChanged
-        _dateRangeSelection.UseWeekEndingDate = True
+        _dateRangeSelection.DatePeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Week
 
         ' A payroll bureau location in a centralised setup offers plain dates only, never pay
         ' periods.
         If _comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
-            _dateRangeSelection.usePayPeriod = False
+            _dateRangeSelection.ShowPeriodSel = False
             _dateRangeSelection.ShowDateSel = True
         Else
-            _dateRangeSelection.usePayPeriod = True
+            _dateRangeSelection.ShowPeriodSel = True
             _dateRangeSelection.ShowDateSel = True
         End If
 
         AbstractStep = AddStep(frmRGDateRangeOrPeriodSelection.ReportTitle, frmRGDateRangeOrPeriodSelection.ReportInstructions, 2, Nothing)
         AddCollectorToStep(AbstractStep, _dateRangeSelection, DockStyle.Fill)
-        _dateRangeSelection.PeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Day
+        _dateRangeSelection.DatePeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Day
         AddHandler _siteSelection.GridSelectionChanged, AddressOf SiteGridChanged
 
         AddHandler GridLoaded, AddressOf FixWagePercentage
@@ -153,10 +153,10 @@ Partial Public Class frmRGSalesAndWagesGraphs
         ' More than one site turns pay periods off and leaves date selection only. A single site
         ' keeps pay periods and passes that site's list so its periods can be offered.
         If _siteSelection(False) > 1 Then
-            _dateRangeSelection.usePayPeriod = False
+            _dateRangeSelection.ShowPeriodSel = False
             _dateRangeSelection.ShowDateSel = True
         Else
-            _dateRangeSelection.usePayPeriod = True
+            _dateRangeSelection.ShowPeriodSel = True
             _dateRangeSelection.SiteList = _siteSelection.SelectedSitesGarviDexList
         End If
     End Sub

@@ -113,9 +113,9 @@ Partial Public Class frmRGSalesAndWagesGraphs
         SQL = ""
 
         'We will group everything by the chosen period
-        DateFrom = _dateRangeSelection.dtpDateFrom.Value
+        DateFrom = _dateRangeSelection.dtpStart.Value
         DateFromText = Format(DateFrom.Date, "dd MMM yyyy")
-        DateToo = _dateRangeSelection.dtpDateToo.Value
+        DateToo = _dateRangeSelection.dtpEnd.Value
         DateTooText = Format(DateToo.Date, "dd MMM yyyy")
 
         'This fetches a tally of all the timesheets with sales/ WT for the date / month.

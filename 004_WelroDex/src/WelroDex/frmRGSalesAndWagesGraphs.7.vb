@@ -17,8 +17,8 @@ Partial Public Class frmRGSalesAndWagesGraphs
         Dim lsDate As Date
         Dim leDate As Date
 
-        lsDate = _dateRangeSelection.Start_Date.Value.Date
-        leDate = _dateRangeSelection.End_Date.Value.Date
+        lsDate = _dateRangeSelection.dtpStart.Value.Date
+        leDate = _dateRangeSelection.dtpEnd.Value.Date
 
         Dim SalesAndWagesQueryTable As DataTable = BuildWagesTable(lsDate, leDate, False)
 

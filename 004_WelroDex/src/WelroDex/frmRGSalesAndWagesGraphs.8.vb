@@ -52,8 +52,8 @@ Partial Public Class frmRGSalesAndWagesGraphs
         For SiteCurrentScoreCount = 0 To _siteSelection.SelectedSitesList(False).Count - 1
             SiteName = _siteSelection.SelectedSitesList(False).Keys(SiteCurrentScoreCount)
             SiteData = New clsSiteFiles(SiteName, GarviDex, Access, Nothing)
-            SiteSettings = SiteData.SiteSettings
-            GlobalSettings = SiteData.SettingsGlobal
+            SiteSettings = SiteData.SiteSettings_V1
+            GlobalSettings = SiteData.Site_GlobalSettings_V1
             SpreadAmountPerDay = 0
             ' With no spread set, both the daily amount and the remainder stay at zero.
             If GlobalSettings.Roster.SpreadAmountAcrossBudgets <> 0 Then
@@ -168,9 +168,9 @@ Partial Public Class frmRGSalesAndWagesGraphs
 
         ReportName = BaseReportName
 
-        StartDate = CDate(_dateRangeSelection.FromDate(False))
+        StartDate = CDate(_dateRangeSelection.dtpStart.Value)
         SlaceDateStart = StartDate.ToString(StringTable.StringTable.GetMessageText(17108))
-        EndDate = CDate(_dateRangeSelection.ToDate(False))
+        EndDate = CDate(_dateRangeSelection.dtpEnd.Value)
         SlaceDateEnd = EndDate.ToString(StringTable.StringTable.GetMessageText(17108))
         ' Chr maps 150 through the system ANSI code page to build the separator between the two
         ' dates.

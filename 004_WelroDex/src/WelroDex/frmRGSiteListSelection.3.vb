@@ -22,6 +22,11 @@ Partial Public Class frmRGSiteListSelection
     Public HideCentralDate As Boolean = False
 
 
+    ' The reports make their site selection with New(): the central timesheet date stays offered.
+    Public Sub New()
+        Me.New(False)
+    End Sub
+
     Public Sub New(ByVal HideCentralDateSelection As Boolean)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
@@ -50,9 +55,9 @@ Partial Public Class frmRGSiteListSelection
         Dim SiteList As New List(Of String)
         ' Row 0 is skipped, so only rows 1 to Count - 1 supply site codes. A grid with no rows
         ' past row 0 gives an empty site list.
-        Dim NumRows As Integer = Me.SiteGrid.Rows.Count - 1
+        Dim NumRows As Integer = Me.grdSiteList.Rows.Count - 1
         For IDX As Integer = 1 To NumRows
-            SiteList.Add(CStr(Me.SiteGrid(IDX, StringTable.StringTable.GetMessageText(43298))))
+            SiteList.Add(CStr(Me.grdSiteList(IDX, StringTable.StringTable.GetMessageText(43298))))
         Next
         Dim SiteSel As String = Me._utils.MakeSel(SiteList)
 

@@ -174,11 +174,11 @@ Partial Public Class frmRGSiteListSelection
         ' it is unchecked and hidden.
         If Not HideCentralDate AndAlso _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
             _tpTsDate.TabVisible = True
-            tpPgb.TabVisible = _comodFiles.GarviDex.UsePayGroupBatches
+            _tppgb.TabVisible = _comodFiles.GarviDex.UsePayGroupBatches
             chkAdvFilter.Checked = True
         Else
             _tpTsDate.TabVisible = True
-            tpPgb.TabVisible = False
+            _tppgb.TabVisible = False
             chkAdvFilter.Checked = False
             'here set visible false the selection fields that should not be visible
             chkAdvFilter.Visible = False
@@ -194,7 +194,7 @@ Partial Public Class frmRGSiteListSelection
     Public Sub AddHAndlers()
         RemoveHandler _lvwbatches.ItemChecked, AddressOf ApplyFilter
         RemoveHandler _lvwstates.ItemChecked, AddressOf ApplyFilter
-        RemoveHandler lvReportGroups.ItemChecked, AddressOf ApplyFilter
+        RemoveHandler _lvReportGroups.ItemChecked, AddressOf ApplyFilter
         RemoveHandler ucGBBatches.CheckedChanged, AddressOf ApplyFilter
         RemoveHandler ucStates.CheckedChanged, AddressOf ApplyFilter
         RemoveHandler ucSportalGroups.CheckedChanged, AddressOf ApplyFilter
@@ -206,7 +206,7 @@ Partial Public Class frmRGSiteListSelection
 
         AddHandler _lvwbatches.ItemChecked, AddressOf ApplyFilter
         AddHandler _lvwstates.ItemChecked, AddressOf ApplyFilter
-        AddHandler lvReportGroups.ItemChecked, AddressOf ApplyFilter
+        AddHandler _lvReportGroups.ItemChecked, AddressOf ApplyFilter
         AddHandler ucSportalGroups.CheckedChanged, AddressOf ApplyFilter
         AddHandler ucGBBatches.CheckedChanged, AddressOf ApplyFilter
         AddHandler ucStates.CheckedChanged, AddressOf ApplyFilter

@@ -15,11 +15,11 @@ Partial Public Class frmRGSiteListSelection
 
         ' OrElse checks the count first, so the lookup by this window's handle only runs when the
         ' map has entries.
-        If SiteFileFactory.RosterHelpers.GetSiteFilesByWindow().Count = 0 OrElse Not SiteFileFactory.RosterHelpers.GetSiteFilesByWindow().ContainsKey(CLng(Me.ParentForm.Handle.ToString())) Then
+        If CompilerShims.RosterHelpers.SortedSiteFiles.Count = 0 OrElse Not CompilerShims.RosterHelpers.SortedSiteFiles.ContainsKey(CLng(Me.ParentForm.Handle.ToString())) Then
             ApplyFormStyle(Me.ParentForm)
         End If
 
-        If SiteFileFactory.RosterHelpers.GetSiteFilesByWindow()(CLng(Me.ParentForm.Handle.ToString())).Count = 0 Then
+        If CompilerShims.RosterHelpers.SortedSiteFiles(CLng(Me.ParentForm.Handle.ToString())).Count = 0 Then
             ApplyFormStyle(Me.ParentForm)
         End If
 
@@ -42,19 +42,19 @@ Partial Public Class frmRGSiteListSelection
                     .Styles.Add(StringResources2.StringTable.GetMessageText(535736)).BackColor = Color.Yellow
                 End If
 
-                For I As Integer = 0 To SiteFileFactory.RosterHelpers.PageIndexes.Count - 1
+                For I As Integer = 0 To CompilerShims.RosterHelpers.PageIndexes.Count - 1
                     ShowProgress(I, grdSiteList.Rows.Count - 1)
 
-                    Dim key As String = SiteFileFactory.RosterHelpers.PageIndexes.Keys(I)
+                    Dim key As String = CompilerShims.RosterHelpers.PageIndexes.Keys(I)
 
-                    Dim sitename As String = SiteFileFactory.RosterHelpers.PageIndexes(key).SiteName
-                    Dim PrimaryClient As String = SiteFileFactory.RosterHelpers.PageIndexes(key).PrimaryClient
-                    Dim sitecode As String = SiteFileFactory.RosterHelpers.PageIndexes(key).SiteCode
+                    Dim sitename As String = CompilerShims.RosterHelpers.PageIndexes(key).SiteName
+                    Dim PrimaryClient As String = CompilerShims.RosterHelpers.PageIndexes(key).PrimaryClient
+                    Dim sitecode As String = CompilerShims.RosterHelpers.PageIndexes(key).SiteCode
                     Dim tdept As String = ""
 
                     'Add dept name (except for the default)
-                    If SiteFileFactory.RosterHelpers.PageIndexes(key).Department <> key Then
-                        tdept = SiteFileFactory.RosterHelpers.PageIndexes(key).Department
+                    If CompilerShims.RosterHelpers.PageIndexes(key).Department <> key Then
+                        tdept = CompilerShims.RosterHelpers.PageIndexes(key).Department
                     End If
 
                     If Not UseClients.Contains(PrimaryClient) Then
@@ -67,7 +67,7 @@ Partial Public Class frmRGSiteListSelection
 
                     ' The second argument is True only when exactly one site exists. The last
                     ' argument ranks the current user's own key as 1 and every other key as 99.
-                    AddRow(key, SiteFileFactory.RosterHelpers.PageIndexes.Count = 1, sitename, PrimaryClient, sitecode, Nothing, tdept, If(key = modSession.Username, 1, 99))
+                    AddRow(key, CompilerShims.RosterHelpers.PageIndexes.Count = 1, sitename, PrimaryClient, sitecode, Nothing, tdept, If(key = modSession.Username, 1, 99))
                 Next
 
                 ' CopyToDataTable throws on an empty row array, so sorting is skipped when there
@@ -166,7 +166,7 @@ Partial Public Class frmRGSiteListSelection
         ' With no groups the list is not cleared, so old items stay behind the hidden tab.
         If _groupSites.Count > 0 Then
 
-            Dim lvReportGroups As ListView = Me.lvReportGroups
+            Dim lvReportGroups As ListView = Me._lvReportGroups
 
             lvReportGroups.Items.Clear()
 

@@ -60,8 +60,8 @@ Namespace WelroDex
             'Filter by state
             If CType(GetUcStates(Me), uctGroupCheck)(False) Then
                 listStates = New List(Of String)
-                For i = 0 To lvwstates.CheckedItems.Count - 1
-                    State = CStr(lvwstates.CheckedItems(i).Tag)
+                For i = 0 To _lvwstates.CheckedItems.Count - 1
+                    State = CStr(_lvwstates.CheckedItems(i).Tag)
                     listStates.Add(State.ToLower())
                 Next
 
@@ -81,8 +81,8 @@ Namespace WelroDex
             'Filter by batch
             If CType(GetUcGBBatches(Me), uctGroupCheck)(False) Then
                 listBatches = New List(Of String)
-                For i = 0 To lvwbatches.CheckedItems.Count - 1
-                    Batch = lvwbatches.CheckedItems(i).Text
+                For i = 0 To _lvwbatches.CheckedItems.Count - 1
+                    Batch = _lvwbatches.CheckedItems(i).Text
                     listBatches.Add(Batch.ToLower())
                 Next
 
@@ -100,8 +100,8 @@ Namespace WelroDex
             'Filter by report group
             If ucSportalGroups(False) Then
                 listSites = New List(Of String)
-                For i = 0 To lvReportGroups.CheckedItems.Count - 1
-                    RptGroup = lvReportGroups.CheckedItems(i).Text
+                For i = 0 To _lvReportGroups.CheckedItems.Count - 1
+                    RptGroup = _lvReportGroups.CheckedItems(i).Text
                     ' A group counts only when its lowercased name is in _groupLabels and its name
                     ' as shown is in _groupSites.
                     If _groupLabels.ContainsKey(RptGroup.ToLower()) AndAlso _groupSites.ContainsKey(RptGroup) Then

@@ -8,6 +8,11 @@ Partial Public Class frmRGSiteListSelection
     Dim ReadOnlyNonVisibleRows As CellStyle
     Dim EditableNonVisibleRows As CellStyle
 
+    ' The site grid's column names as AddRow fills them: no prefix, the tick column and the site name.
+    Private ReadOnly colSite As String = String.Empty
+    Private ReadOnly conSelect As String = CStr(StringTable.StringTable.GetMessageText(320574))
+    Private ReadOnly conStoreName As String = CStr(StringTable.StringTable.GetMessageText(320590))
+
     ''' <summary>
     ''' Checks are ordered so processed outranks submitted, which outranks unsubmitted; each early
     ''' Exit Sub stops a lower status from restyling a row already matched.
@@ -41,7 +46,7 @@ Partial Public Class frmRGSiteListSelection
                 vProcessedRow = grdSiteList.FindRow(xSiteName, 1, grdSiteList.Cols(colSite & conStoreName).Index, False, True, False)
                 If vProcessedRow > 0 Then
                     grdSiteList.Rows(vProcessedRow).Style = ReadOnlyNonVisibleRows
-                    grdSiteList(vProcessedRow, colSite & conSelect) = chkToggle.Checked OrElse chkSelectProcessed.Checked
+                    grdSiteList(vProcessedRow, colSite & conSelect) = chkToggle.Checked OrElse _chkSelectProcessed.Checked
                 End If
                 Exit Sub
             End If
@@ -52,7 +57,7 @@ Partial Public Class frmRGSiteListSelection
                 vSubmittedRow = grdSiteList.FindRow(xSiteName, 1, grdSiteList.Cols(colSite & conStoreName).Index, False, True, False)
                 If vSubmittedRow > 0 Then
                     grdSiteList.Rows(vSubmittedRow).Style = SubmittedCellStyle
-                    grdSiteList(vSubmittedRow, colSite & conSelect) = chkToggle.Checked OrElse chkSelectSubmitted.Checked
+                    grdSiteList(vSubmittedRow, colSite & conSelect) = chkToggle.Checked OrElse _chkSelectSubmitted.Checked
                 End If
                 Exit Sub
             End If
@@ -61,7 +66,7 @@ Partial Public Class frmRGSiteListSelection
         vUnsubmittedRow = grdSiteList.FindRow(xSiteName, 1, grdSiteList.Cols(colSite & conStoreName).Index, False, True, False)
         If vUnsubmittedRow > 0 Then
             grdSiteList.Rows(vUnsubmittedRow).Style = EditableNonVisibleRows
-            grdSiteList(vUnsubmittedRow, colSite & conSelect) = chkToggle.Checked OrElse chkSelectUnSubmitted.Checked
+            grdSiteList(vUnsubmittedRow, colSite & conSelect) = chkToggle.Checked OrElse _chkSelectUnSubmitted.Checked
         End If
     End Sub
 
@@ -81,10 +86,10 @@ Partial Public Class frmRGSiteListSelection
             ' 0 when the start index is 0. Zero means the period starts on the default day.
             Dim vCheckDate As Integer = Weekday(vTSDate.AddDays(-IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), FirstDayOfWeek.Monday) - 1 - _comodFiles.GarviDex.StartingWeekDayIndex
             Dim vOffCycle As Boolean = False
-            Dim vTSEndDate As Date = CDate(Format(dtTsEndDate.Value, vc_DateFormat))
+            Dim vTSEndDate As Date = CDate(Format(dtTsEndDate.Value, Utils.MyDateFormat))
             ' Both sides go through the same format round trip so the comparison uses the same
             ' precision.
-            Dim vNextWeeklyCentralisedPayrollStartDate As Date = CDate(Format(_comodFiles.GarviDex.CentralisedPayrollStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6) + vCheckDate), vc_DateFormat))
+            Dim vNextWeeklyCentralisedPayrollStartDate As Date = CDate(Format(_comodFiles.GarviDex.CentralisedPayrollStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6) + vCheckDate), Utils.MyDateFormat))
 
             ' End dates before the first centralised period leave the grid unfiltered and
             ' uncoloured.
@@ -143,7 +148,7 @@ Partial Public Class frmRGSiteListSelection
                     End If
 
                     _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
-                    _comodFiles.Access.Clone()
+                    _comodMain.Clone(_comodFiles.Access)
 
                     vRowCount = grdSiteList.FindRow(vSiteName,
                                                     1,

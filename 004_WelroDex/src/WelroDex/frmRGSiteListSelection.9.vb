@@ -31,5 +31,21 @@ Partial Public Class frmRGSiteListSelection
     ''' </summary>
     Public Delegate Sub GridSelectionChangedEventHandler(sender As Object, e As EventArgs)
 
+    ''' <summary>
+    ''' The title and help of the report step that holds this selection (the texts the reports
+    ''' give their site step).
+    ''' </summary>
+    Public Shared ReadOnly Property ReportTitle As String
+        Get
+            Return CStr(StringTable.StringTable.GetMessageText(548636))
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property ReportInstructions As String
+        Get
+            Return CStr(StringTable.StringTable.GetMessageText(548664))
+        End Get
+    End Property
+
 End Class
 End Namespace

@@ -116,5 +116,29 @@ Partial Public Class frmRGSiteListSelection
     Friend Shared Sub SetItemChecked(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, ListViewItem).Checked = value
     End Sub
+
+    Friend Function GetFilterTimer() As Timer
+        Return tmrFilter
+    End Function
+
+    Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Sub RemoveItemCheckedHandler(ByVal listView As Object, ByVal handler As Object)
+        RemoveHandler DirectCast(listView, ListView).ItemChecked, DirectCast(handler, ItemCheckedEventHandler)
+    End Sub
+
+    Friend Shared Sub AddItemCheckedHandler(ByVal listView As Object, ByVal handler As Object)
+        AddHandler DirectCast(listView, ListView).ItemChecked, DirectCast(handler, ItemCheckedEventHandler)
+    End Sub
+
+    Friend Shared Function GetListItemAt(ByVal items As Object, ByVal index As Integer) As Object
+        Return DirectCast(items, ListView.ListViewItemCollection)(index)
+    End Function
 End Class
 End Namespace

@@ -87,7 +87,7 @@ Partial Public Class frmRGStaffList
                 Nr(StringTable.StringTable.GetMessageText(585922)) = StaffItem.FixedHours
             End If
 
-            Nr(StringTable.StringTable.GetMessageText(67442)) = StaffItem.StaffCode
+            Nr(StringTable.StringTable.GetMessageText(67442)) = StaffItem.Code
 
             Nr("Gender") = StaffItem.Gender
 

@@ -46,7 +46,7 @@ Partial Public Class frmRGStaffList
 
             If LevelIndex <> -1 Then
                 With mPayLevels(LevelIndex)
-                    dblRate = .GetHourlyRate(Employee.StartGroupAtDate(Now), "", False, Project, strCode)
+                    dblRate = .GetHourlyRate(StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetAge(Employee, Now), "", False, Project, strCode)
                 End With
             End If
 

@@ -53,11 +53,11 @@ Partial Public Class frmRGStaffList
 
                 mSiteFiles = CompilerShims.RosterHelpers.GetSiteFiles(Me, mSiteKey, LSet, accact)
                 CompilerShims.RosterHelpers.TryLoadAccount(mSiteKey)
-                mPayLevels = _comodMain.Clone(Of clPayLevels)(mSiteFiles.PayLevels)
-                _qualifications = _comodMain.Clone(Of clQualifications)(mSiteFiles.Qualifications)
+                mPayLevels = _comodMain.Clone(Of clPayLevels)(mSiteFiles.Site_Pay_Levels_V1)
+                _qualifications = _comodMain.Clone(Of clQualifications)(mSiteFiles.Site_Pay_Level_Auto_Adjustments_V1)
                 IsStringValid(mSiteKey)
 
-                mStaffList = mSiteFiles.StaffList
+                mStaffList = mSiteFiles.Site_Stafflist
                 mSiteFiles.SiteName()
 
                 ' A centralised payroll bureau location always includes sub-sites, whatever the
@@ -68,7 +68,7 @@ Partial Public Class frmRGStaffList
                 End If
 
                 If includeSubSites Then
-                    mStaffList = CType(AdjustForDummySites(mSiteFiles, mSiteFiles.StaffList), StaffList)
+                    mStaffList = CType(AdjustForDummySites(mSiteFiles, mSiteFiles.Site_Stafflist), StaffList)
                 End If
 
                 itemMax = mStaffList.Items.Count - 1
@@ -80,7 +80,7 @@ Partial Public Class frmRGStaffList
                     mstaffitm = mStaffList.Items(rowindex)
 
                     ' Remove the dept not relate to user access level
-                    If Not mSiteFiles.HasRestrictedDepartments OrElse mSiteFiles.AllDepartmentsAllowed OrElse mSiteFiles.EmployeeInAllowedDepts(mstaffitm) Then
+                    If Not mSiteFiles.RestrictDepartments OrElse mSiteFiles.AllDepartmentsAccessible OrElse mSiteFiles.EmployeeInAllowedDepts(mstaffitm) Then
 
                         ' Terminated Flag is handled here
                         qualified = chknonterminated.Checked AndAlso Not mstaffitm.TerminationDate.Set

@@ -122,7 +122,7 @@ Partial Public Class frmRGStaffList
 
                     With GridActions.addColumn(StringResources2.StringTable.GetMessageText(417336), True, -1, False, False, ClColumnProperties.ecolNumericActions.None, False, Nothing)
                         .WordWrap = True
-                        .WordWrapWidth = 500
+                        .WordWrapColWidth = 500
                     End With
                 End If
 

@@ -2,11 +2,25 @@ Imports ObsaTo
 
 Namespace WelroDex
 Public Class frmRGStaffSelection
+    ' The reports make their staff selection with New() and hand it the sites later (SiteList).
+    Public Sub New()
+        MyBase.New
+        Me.InitializeComponent
+    End Sub
+
     Public Sub New(SiteList As SortedList(Of String, clGarviDexSettings))
         MyBase.New
         Me.InitializeComponent
         Me._SiteList = SiteList
     End Sub
+
+    ' The staff table's column names (MakeDataTable); StaffCode is also the table's sort expression.
+    Private Const Waitsel As String = "Select"
+    Private Const SiteType As String = "Site"
+    Private Const PayGroup As String = "PayGroup"
+    Private Const NonPayroll As String = "NonPayroll"
+    Private Const Department As String = "Department"
+    Private Const StaffCode As String = "StaffCode"
 
     Private _SiteList As SortedList(Of String, clGarviDexSettings)
     Public Property SiteList As SortedList(Of String, clGarviDexSettings)

@@ -281,9 +281,9 @@ Public Class frmRGTemplate
         strMessage = BaseReportName
         Dim sDateStr As Date = dtRng.dtpStart.Value
         ' Dates in the title use the user's date format.
-        strDateStart = sDateStr.ToString(GarviDex.UsrDateFormat)
+        strDateStart = sDateStr.ToString(Utils.MyDateFormat)
         sDateStr = dtRng.dtpEnd.Value
-        strDateEnd = sDateStr.ToString(GarviDex.UsrDateFormat)
+        strDateEnd = sDateStr.ToString(Utils.MyDateFormat)
 
         strMessage = strMessage & " - " & LanguageContent.DateRange.MessageText(LanguageConstants.content_DateRange.STEP_NAME, "R") & " " & strDateStart & " " &
             LanguageConstants.Constants.GetMessage(LanguageConstants.MessageConstants.constants_RGReportsToTenant) & " " & strDateEnd

@@ -96,7 +96,7 @@ Partial Public Class frmRGTimeSheetHoursByDate
 
             'The Qualifications bit here is for pyaments that have qualifications, but
             'virtually no current payments are qual payments.
-            HLRate = mpaylevels(PLIndex).GetHourlyRate(Employee.GetPayPeriod(AbsenceDate), "", False, Adjusted, HLPayLevel)
+            HLRate = mpaylevels(PLIndex).GetHourlyRate(StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetAge(Employee, AbsenceDate), "", False, Adjusted, HLPayLevel)
         End If
 
         ' Hiding is applied after the lookup, so a hidden employee gets 0 for non-financial users

@@ -18,13 +18,13 @@ Namespace WelroDex
         Public Overrides Function GetData() As DataTable
             Dim Username As String = Cloud.Session.modSession.Username
             Dim SiteForm As clGarviDexSettings = _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)    'this is the variable used to save copies of the locsoft and other class settings
-            Dim SiteDB As clAccess = CType(_comodFiles.Access.Clone(), clAccess)
+            Dim SiteDB As clAccess = CType(_comodMain.Clone(_comodFiles.Access), clAccess)
             Dim StaffAPI As StaffList = _comodFiles.StaffAPI
             ShowTotalsAtTop = True
             Dim SSF As New SortedList(Of String, clsSiteFiles)
-            Dim PickerDate As Date = SrPeriodSel.dtpStartDate.Value
+            Dim PickerDate As Date = SrPeriodSel.dtpStart.Value
             Dim StartDate As Date = PickerDate.Date
-            PickerDate = SrPeriodSel.dtpEndDate.Value
+            PickerDate = SrPeriodSel.dtpEnd.Value
             Dim EndDate As Date = PickerDate.Date
             Dim SelectedStaff As SortedList(Of String, List(Of String)) = SrStaffSel.SelectedStaff
             Dim HasDepartments As Boolean = False
@@ -39,7 +39,7 @@ Namespace WelroDex
                 SeparateSubSites = True
             End If
 
-            GridActions.Clear()
+            GridActions.ResetCols()
             SSF.Clear()
             ' Setting two fixed rows above and then removing the second leaves exactly one header
             ' row.
@@ -75,7 +75,7 @@ Namespace WelroDex
                         Dim ListOfRosters As List(Of Roster) = SiteFiles.Site_ListOfRosters(Me, StartDate, EndDate)
                         If SeparateSubSites Then
                             For RosterLoop As Integer = 0 To ListOfRosters.Count - 1
-                                ListOfRosters(RosterLoop) = CType(SiteFiles.AdjustDummySiteData(ListOfRosters(RosterLoop)), Roster)
+                                ListOfRosters(RosterLoop) = CType(SiteFiles.AdjustForDummysites_FromCentralised(ListOfRosters(RosterLoop)), Roster)
                             Next
                         End If
 
@@ -90,7 +90,7 @@ Namespace WelroDex
                             ' 23 passes the first test, and one ending on day 5 passes the second.
                             ' Rosters ending before StartDate or starting after EndDate fail both.
                             If (RostEnd >= EndDate And RostStart <= EndDate) OrElse (RostEnd <= EndDate And RostEnd >= StartDate) Then
-                                Dim RostPayGroup As PayGroup = CType(Rost.GetPayGroup(SitePayGroups), PayGroup)
+                                Dim RostPayGroup As PayGroup = CType(CompilerShims.RosterHelpers.FindPayGroupForDate(Rost, SitePayGroups), PayGroup)
                                 ' The sheet covers the roster's own dates, not the report period.
                                 ' Days outside the period are dropped later, when the days are
                                 ' read.
@@ -103,7 +103,7 @@ Namespace WelroDex
                         SiteTimeSheets = SiteFiles.Site_ListOfTimeSheets(Me, StartDate, EndDate, False, chkUseSitetimeSheet.Checked, True)
                         If SeparateSubSites Then
                             For SheetLoop As Integer = 0 To SiteTimeSheets.Count - 1
-                                SiteTimeSheets(SheetLoop) = CType(SiteFiles.AdjustDummySiteData(SiteTimeSheets(SheetLoop)), Timesheet)
+                                SiteTimeSheets(SheetLoop) = CType(SiteFiles.AdjustForDummysites_FromCentralised(SiteTimeSheets(SheetLoop)), Timesheet)
                             Next
                         End If
                     End If
@@ -141,9 +141,9 @@ Namespace WelroDex
             For SiteLoop As Integer = 0 To SSF.Count - 1
                 Dim SiteCode As String = SSF.Keys(SiteLoop)
                 Dim ShowSite As Boolean = Not String.IsNullOrEmpty(SiteCode)
-                Dim PayLevels As clPayLevels = SSF(SiteCode).Site_PayLevels()
-                Dim Qualifications As clQualifications = SSF(SiteCode).Site_Qualifications()
-                SSF(SiteCode).Site_GlobalSettings()
+                Dim PayLevels As clPayLevels = SSF(SiteCode).Site_Pay_Levels_V1()
+                Dim Qualifications As clQualifications = SSF(SiteCode).Site_Pay_Level_Auto_Adjustments_V1()
+                SSF(SiteCode).Site_GlobalSettings_V1()
                 Dim SiteDepts As Departments = SSF(SiteCode).Site_Departments(False)
                 Dim SiteAward As CustomisedAward = SSF(SiteCode).Site_CustomisedAward(Me)
 
@@ -153,8 +153,8 @@ Namespace WelroDex
                     ' code, the first site in site-code order supplies the colours.
                     If Not _departmentList.Contains(DeptCode) Then
                         _departmentList.Add(DeptCode)
-                        Dim TextColour As Color = Color.FromArgb(CType(SSF(SiteCode).Site_DeptColour(DeptCode), clColours.clDeptColour).TextColour)
-                        Dim FillColour As Color = Color.FromArgb(CType(SSF(SiteCode).Site_DeptColour(DeptCode), clColours.clDeptColour).FillColour)
+                        Dim TextColour As Color = Color.FromArgb(CType(SSF(SiteCode).Site_Dept_Colour_V1(DeptCode), clColours.clDeptColour).TextColour)
+                        Dim FillColour As Color = Color.FromArgb(CType(SSF(SiteCode).Site_Dept_Colour_V1(DeptCode), clColours.clDeptColour).FillColour)
                         AddDeptToList(DeptCode, TextColour, FillColour)
                     End If
                 Next
@@ -176,7 +176,7 @@ Namespace WelroDex
                     Dim StaffName As String = ""
                     For SheetLoop As Integer = 0 To SiteSheets.Count - 1
                         Dim ts As Timesheet = SiteSheets(SheetLoop)
-                        Dim Award As CustomisedAward = CType(ts.UseCustomisedAward(SiteAward), CustomisedAward)
+                        Dim Award As CustomisedAward = CType(_comodMain.UseCustomisedAwardFromTimesheetOrServer(ts, SiteAward), CustomisedAward)
                         Dim SiteProgress As String = (SiteLoop + 1).ToString() & StringResources2.StringTable.GetMessageText(17368) & SSF.Count.ToString()
                         ShowProgress(SheetLoop + 1, SiteSheets.Count, StringResources2.StringTable.GetMessageText(569930) & SiteProgress & StringResources2.StringTable.GetMessageText(571898))
 
@@ -196,7 +196,7 @@ Namespace WelroDex
                                             Dim TSShift As Timesheet.Shift = TSDay.Shifts(ShiftLoop)
                                             Dim StaffItem As StaffListItem = CompilerShims.RosterHelpers.GetOrCreateStaffItem(TSShift.StaffCode, TSStaff)
 
-                                            If Not Site.RestrictDepartments() OrElse Site.AllDepartmentsAccessible() OrElse Site.StaffInAllowedDepartments(StaffItem) Then
+                                            If Not Site.RestrictDepartments() OrElse Site.AllDepartmentsAccessible() OrElse Site.EmployeeInAllowedDepts(StaffItem) Then
                                                 GetBaseRate(StaffItem, PayLevels, Qualifications, ts.StartDate, ts.EndDate, DayDate)
 
                                                 Dim IncludeShift As Boolean = False
@@ -218,7 +218,7 @@ Namespace WelroDex
                                                 ' HideOnReports overrides the payroll choice. Staff
                                                 ' not found in the site list, giving index -1, are
                                                 ' not hidden by this check.
-                                                Dim StaffIndex As Integer = SiteStaff.IndexOf(TSShift.StaffCode, True)
+                                                Dim StaffIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(SiteStaff, TSShift.StaffCode, True)
                                                 If StaffIndex <> -1 Then
                                                     If SiteStaff.Items(StaffIndex).HideOnReports Then
                                                         IncludeShift = False
@@ -240,15 +240,15 @@ Namespace WelroDex
                                                     End If
                                                 End If
 
-                                                If SrStaffSel.UsingFilter Then
+                                                If SrStaffSel.UsingStaffFilter Then
                                                     IncludeShift = IncludeShift AndAlso RosterQueries.RosterQueryHelpers.IsStaffVisible(SiteCode, StaffItem, SrStaffSel.FilterText, SrStaffSel.SelectedStaff)
                                                 End If
 
-                                                Dim DeptCode As String = CStr(StaffItem.DefaultDepartment(SiteCode, _comodFiles.GarviDex))
+                                                Dim DeptCode As String = CStr(StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(StaffItem, SiteCode, _comodFiles.GarviDex))
                                                 ' The department test uses the staff member's
                                                 ' default department for the site, not the split's
                                                 ' role.
-                                                If IncludeShift AndAlso SrDepts.DeptSelection(False) Then
+                                                If IncludeShift AndAlso SrDepts.ucchkSelDept(False) Then
                                                     If Not SrDepts.SelectedDept.Contains(DeptCode) Then
                                                         IncludeShift = False
                                                     End If
@@ -288,14 +288,14 @@ Namespace WelroDex
                                                                         Dim PaidHours As Single = 0
                                                                         Dim TotalHours As Single = 0
                                                                         Dim BudgetCost As Single = 0
-                                                                        Dim FixedRate As Single = ts.PayGroups.Columns(ColIndex).FixedRate(Award)
+                                                                        Dim FixedRate As Single = AwardUtilsv2_0.modAPIAwardv2_0.GetFixedRate(ts.PayGroups.Columns(ColIndex), Award)
 
                                                                         ' A negative fixed rate means the column has none,
                                                                         ' and the split's own cost stands. Otherwise the
                                                                         ' cost is rebuilt from the award: multiplier 1.5
                                                                         ' times rate 30 times 2 hours gives 90.
                                                                         If Not FixedRate < 0 Then
-                                                                            Cost = ts.PayGroups.Columns(ColIndex).Multiplier(Award) * FixedRate * Hours
+                                                                            Cost = AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(ts.PayGroups.Columns(ColIndex), Award) * FixedRate * Hours
                                                                         End If
 
                                                                         ' Columns excluded from paid hours keep their cost
@@ -369,10 +369,10 @@ Namespace WelroDex
                                     Dim AdjStaffCode As String = ts.Adjustments.Keys(AdjLoop)
                                     If SelectedStaff.Count = 0 OrElse (SelectedStaff.ContainsKey(SiteCode) AndAlso SelectedStaff(SiteCode).Contains(AdjStaffCode)) Then
                                         Dim AdjStaff As StaffListItem = CompilerShims.RosterHelpers.GetOrCreateStaffItem(AdjStaffCode, TSStaff)
-                                        If Not Site.RestrictDepartments() OrElse Site.AllDepartmentsAccessible() OrElse Site.StaffInAllowedDepartments(AdjStaff) Then
+                                        If Not Site.RestrictDepartments() OrElse Site.AllDepartmentsAccessible() OrElse Site.EmployeeInAllowedDepts(AdjStaff) Then
                                             StaffName = _StaffListItem.modAPIStaffListItem.FullName(SiteCode, AdjStaff, rdSurnameFirstName.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
                                             Dim AdjPayGroup As String = AdjStaff.PayGroup
-                                            Dim AdjDept As String = CStr(AdjStaff.DefaultDepartment(SiteCode, _comodFiles.GarviDex))
+                                            Dim AdjDept As String = CStr(StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(AdjStaff, SiteCode, _comodFiles.GarviDex))
                                             If Not HasDepartments AndAlso AdjDept <> "" Then
                                                 HasDepartments = True
                                             End If
@@ -451,7 +451,7 @@ Namespace WelroDex
             ' Puts back the copies taken at the start, so the per-site changes made above do not
             ' outlast the report.
             _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(SiteForm)
-            _comodFiles.Access = CType(SiteDB.Clone(), clAccess)
+            _comodFiles.Access = CType(_comodMain.Clone(SiteDB), clAccess)
             _comodFiles.StaffAPI = StaffAPI
             Return _reportTable
         End Function

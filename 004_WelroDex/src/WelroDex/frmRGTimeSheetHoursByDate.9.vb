@@ -157,8 +157,8 @@ Partial Public Class frmRGTimeSheetHoursByDate
                     GoTo NextColNo
                 End If
                 With .addColumn(VariableColumnName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-                    .Format = clReportGridActions.RGTimeSheetHoursFormat
-                    .NumericActions = clGRidActions.ClColumnProperties.ecolNumericActions.None
+                    .ColumnFormat = clReportGridActions.RGTimeSheetHoursFormat
+                    .NumericAction = clGRidActions.ClColumnProperties.ecolNumericActions.None
                 End With
 NextColNo:
                 TimeCardDataTableCol = TimeCardDataTableCol + 1
@@ -222,8 +222,8 @@ NextColNo:
                     GoTo NextColNo
                 End If
                 With .addColumn(VariableColumnName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-                    .Format = clReportGridActions.RGTimeSheetHoursFormat
-                    .NumericActions = clGRidActions.ClColumnProperties.ecolNumericActions.Total
+                    .ColumnFormat = clReportGridActions.RGTimeSheetHoursFormat
+                    .NumericAction = clGRidActions.ClColumnProperties.ecolNumericActions.Total
                 End With
 NextColNo:
                 TimeCardDataTableCol = TimeCardDataTableCol + 1
@@ -283,10 +283,10 @@ NextColNo:
         Dim UsePeriodEnd As String
 
         PeriodStart = SrPeriodSel.dtpStart.Value
-        UsePeriodStart = PeriodStart.ToString(gcDateFormat)
+        UsePeriodStart = PeriodStart.ToString(Utils.MyDateFormat)
 
         PeriodEnd = SrPeriodSel.dtpEnd.Value
-        UsePeriodEnd = PeriodEnd.ToString(gcDateFormat)
+        UsePeriodEnd = PeriodEnd.ToString(Utils.MyDateFormat)
 
         UseRepTitle = UseRepTitle & " between " & UsePeriodStart & " and " & UsePeriodEnd & " for "
         ReportTitle = UseRepTitle

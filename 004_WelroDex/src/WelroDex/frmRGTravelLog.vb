@@ -67,7 +67,7 @@ Public Class frmRGTravelLog
 
         Select Case TabIndex
             Case 0
-                If Me.OneSiteList.SelectedSitesCount(False) = 0 Then
+                If Me.OneSiteList.SelectedSitesListCount(False) = 0 Then
                     ErrorList.Add("You must select a site to report on")
                     ValidTabInfo = False
                 End If
@@ -213,7 +213,7 @@ Public Class frmRGTravelLog
 
         StaffListeDelUsers = New SortedList(Of String, ObsaTo.Core.StaffListItem)
 
-        For t = 0 To Me.OneSiteList.SelectedSitesCount(False) - 1
+        For t = 0 To Me.OneSiteList.SelectedSitesListCount(False) - 1
 
             psite = OneSiteList.SelectedSitesList(True).Keys.Item(t)
             sf = CompilerShims.RosterHelpers.GetSiteFiles(Me, psite, settings, access)
@@ -345,7 +345,7 @@ Public Class frmRGTravelLog
 
         u = New Utils
 
-        For Y = 0 To Me.OneSiteList.SelectedSitesCount(False) - 1
+        For Y = 0 To Me.OneSiteList.SelectedSitesListCount(False) - 1
             SiteCode = Me.OneSiteList.SelectedSitesList(True).Keys(Y)
             list.Add(SiteCode)
         Next

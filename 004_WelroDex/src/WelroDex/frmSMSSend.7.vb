@@ -82,7 +82,7 @@ Partial Public Class frmSMSSend
                 End If
             Next
 
-            cmbChkDepts.EndOfItems()
+            cmbChkDepts.SetSelItems()
             AddHandler cmbChkDepts.SelectedIndexChanged, AddressOf cmbChkDepts_SelectedIndexChanged
         Else
             _comodFiles.SetVisible(pnlDepts, False)

@@ -246,17 +246,17 @@ Partial Class frmSMSSend
         '
         'cmbChkDepts
         '
-        Me.cmbChkDepts.AllowResizing = True
-        Me.cmbChkDepts.CheckOnClick = True
-        Me.cmbChkDepts.CollapsedHeight = 22
+        Me.cmbChkDepts._AllowResizing = True
+        Me.cmbChkDepts._CheckOnClick = True
+        Me.cmbChkDepts._CollapsedHeight = 22
         Me.cmbChkDepts._DelaySelectedIndexChangeUntilCollapse = False
         Me.cmbChkDepts._EmptylistText = ""
         Me.cmbChkDepts._ForceBorderStyle = System.Windows.Forms.BorderStyle.None
         Me.cmbChkDepts._InitialDropDownItemsCount = 10
-        Me.cmbChkDepts.MimicDropDownSingleSelect = False
-        Me.cmbChkDepts.SelectedIndex = -1
-        Me.cmbChkDepts.SelectedItem = Nothing
-        Me.cmbChkDepts.ShowSelectAll = True
+        Me.cmbChkDepts._MimicDropDownSingleSelect = False
+        Me.cmbChkDepts._SelectedIndex = -1
+        Me.cmbChkDepts._SelectedItem = Nothing
+        Me.cmbChkDepts._ShowSelectAll = True
         Me.cmbChkDepts._SortedList = True
         Me.cmbChkDepts.DataSource = Nothing
         Me.cmbChkDepts.DisplayMember = ""

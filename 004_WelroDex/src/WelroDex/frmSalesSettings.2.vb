@@ -289,18 +289,18 @@ Partial Public Class frmSalesSettings
         '
         'cmbTills
         '
-        Me.cmbTills.AllowResizing = True
+        Me.cmbTills._AllowResizing = True
         Me.cmbTills._CheckOnClick = True
-        Me.cmbTills.CollapsedHeight = 22
-        Me.cmbTills.DelaySelectedIndexChangeUntilCollapse = False
+        Me.cmbTills._CollapsedHeight = 22
+        Me.cmbTills._DelaySelectedIndexChangeUntilCollapse = False
         Me.cmbTills._EmptylistText = ""
-        Me.cmbTills.ForceBorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.cmbTills.InitialDropDownItemsCount = 10
-        Me.cmbTills.MimicDropDownSingleSelect = False
-        Me.cmbTills.SelectedIndex = -1
-        Me.cmbTills.SelectedItem = Nothing
-        Me.cmbTills.ShowSelectAll = True
-        Me.cmbTills.SortedList = True
+        Me.cmbTills._ForceBorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.cmbTills._InitialDropDownItemsCount = 10
+        Me.cmbTills._MimicDropDownSingleSelect = False
+        Me.cmbTills._SelectedIndex = -1
+        Me.cmbTills._SelectedItem = Nothing
+        Me.cmbTills._ShowSelectAll = True
+        Me.cmbTills._SortedList = True
         Me.cmbTills.DataSource = Nothing
         Me.cmbTills.DisplayMember = ""
         Me.cmbTills.LoadingData = False

@@ -147,7 +147,7 @@ Partial Public Class frmSalesSettings
         If AppSettings.ControlHelpers.CaptureInProgress AndAlso NewLookDropDowncheckBox IsNot Nothing Then
             ' During capture, the checked values come from the NewCombo. Count and the indexer are
             ' then resolved late-bound on Object.
-            NewLookObject = NewLookDropDowncheckBox.CheckedValues
+            NewLookObject = NewLookDropDowncheckBox.CheckedItems
         Else
             NewLookObject = GetUnitsListBox(Me).CheckedItems
         End If

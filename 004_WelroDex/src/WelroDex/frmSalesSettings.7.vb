@@ -235,7 +235,7 @@ Partial Public Class frmSalesSettings
 
             TillItem = StringTable.StringTable.GetMessageText(383246) & _tillList(k)
 
-            cmbTills.AddItem(TillItem, False)
+            cmbTills.Add(TillItem, False)
 
             If ControlHelpers.CaptureInProgress Then
                 If NewLookDropDowncheckBox IsNot Nothing Then
@@ -249,7 +249,7 @@ Partial Public Class frmSalesSettings
 
             FileItem = StringTable.StringTable.GetMessageText(383262) & _companyFileList(j)
 
-            cmbTills.AddItem(FileItem, False)
+            cmbTills.Add(FileItem, False)
 
             If ControlHelpers.CaptureInProgress Then
                 If NewLookDropDowncheckBox IsNot Nothing Then

@@ -36,6 +36,13 @@ Public Class frmSendEmail
     End Sub
 
     ''' <summary>
+    ''' Initialize form for a single message
+    ''' </summary>
+    Sub New(Message As EmailMessage)
+        Me.New(New List(Of EmailMessage) From {Message})
+    End Sub
+
+    ''' <summary>
     ''' Form load.  Skins the form.
     ''' </summary>
     ''' <param name="sender"></param>

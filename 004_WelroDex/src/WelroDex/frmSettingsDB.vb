@@ -189,5 +189,34 @@ Partial Class frmSettingsDB
     Friend Shared Function GetUpdateHourlyRadio(ByVal target As Object) As Object
         Return DirectCast(target, frmSettingsDB).radUpdateHourly
     End Function
+
+    Friend Shared Sub SetCheckGroupText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctGroupCheck).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetOptionChecked(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGroupOption).Checked = value
+    End Sub
+
+    Friend Shared Sub SetOptionText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctGroupOption).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Function IsSystemEngineerLoggedIn(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function ShowMessageBox(ByVal owner As Object, ByVal text As Object, Optional ByVal caption As Object = Nothing, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+        If caption Is Nothing Then Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text))
+        Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
+    End Function
+
+    Friend Shared Sub SetCheckContainerHidden(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Global.WelroDex.uctGroupCheck).HideContainer = value
+    End Sub
+
+    Friend Shared Sub SetOptionContainerHidden(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, Global.WelroDex.uctGroupOption).HideContainer = value
+    End Sub
 End Class
 End Namespace

@@ -89,8 +89,8 @@ Partial Public Class frmSimpleSalonIntegration
                 ' Filter on company IDs, staff key and shift date, so every shift for one staff
                 ' member on one day lands in the same grid row.
                 searchMask = StringTable.StringTable.GetMessageText(670572) & ut.MakeSel(siteInfo.CompanyIDs)
-                searchMask = searchMask & StringTable.StringTable.GetMessageText(670602) & ut.SquoteText(roserKeyStaff)
-                searchMask = searchMask & StringTable.StringTable.GetMessageText(670642) & ut.SquoteText(rosDate.ToString(StringTable.StringTable.GetMessageText(12760)))
+                searchMask = searchMask & StringTable.StringTable.GetMessageText(670602) & ut.Squote(roserKeyStaff)
+                searchMask = searchMask & StringTable.StringTable.GetMessageText(670642) & ut.Squote(rosDate.ToString(StringTable.StringTable.GetMessageText(12760)))
 
                 foundRows = rosterData.Select(searchMask)
 

@@ -13,8 +13,8 @@ Partial Class frmSportalLeaveRequestRestrictions
     Public WithEvents chkLeaveRoles As System.Windows.Forms.CheckedListBox
     Public WithEvents btnAddDays As System.Windows.Forms.Button
     Public WithEvents btnRemove As System.Windows.Forms.Button
-    Public WithEvents _lbldeleted As System.Windows.Forms.Label
-    Public WithEvents _lblclash As System.Windows.Forms.Label
+    Public WithEvents lbldeleted As System.Windows.Forms.Label
+    Public WithEvents lblclash As System.Windows.Forms.Label
     Public WithEvents NewLabel As System.Windows.Forms.Label
     Public WithEvents btnReloadDates As System.Windows.Forms.Button
     Public WithEvents btnOk As System.Windows.Forms.Button

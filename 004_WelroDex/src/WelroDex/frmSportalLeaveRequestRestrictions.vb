@@ -158,5 +158,57 @@ Partial Public Class frmSportalLeaveRequestRestrictions
     Friend Shared Function ToUpperText2(ByVal text As Object) As Object
         Return Global.WelroDex.Xero.modXero.ToUpperText(text)
     End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetSiteCodeForSportal() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
+
+    Friend Shared Function FindDepartmentIndex(ByVal departments As Object, ByVal name As Object) As Integer
+        Return DirectCast(departments, Global.WelroDex.clGarviDexSettings.clDepartments).IndexOf(CStr(name))
+    End Function
+
+    Friend Shared Function FetchApprovalActionsGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).grdApprovalActions
+    End Function
+
+    Friend Shared Function FetchDeptEmailsWrapper(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).pnlDeptEmailsWrapper
+    End Function
+
+    Friend Shared Function FetchDeptLimitsGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).grdDeptLimits
+    End Function
+
+    Friend Shared Function FetchDeptLimitsWrapper(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).pnlDeptLimitsWrapper
+    End Function
+
+    Friend Shared Function FetchEmailNotificationsGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).grdEmailNotifications
+    End Function
+
+    Friend Shared Function FetchLeaveCodesGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).grdLeaveCodes
+    End Function
+
+    Friend Shared Function FetchRestrictCountPanels(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).scRestrictCountPanels
+    End Function
+
+    Friend Shared Function FetchSendAdminEmailsCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).uchkSendAdminEmails
+    End Function
+
+    Friend Shared Sub SetPanel1Collapsed(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, SplitContainer).Panel1Collapsed = value
+    End Sub
+
+    Friend Shared Function GetGridRowCount(ByVal rows As Object) As Integer
+        Return DirectCast(rows, C1.Win.C1FlexGrid.RowCollection).Count
+    End Function
 End Class
 End Namespace

@@ -27,7 +27,7 @@ Partial Public Class frmStaffEdit_API
         Dim iSite As Integer
         Dim iPayrollSite As Integer
         Dim dtDOB As Date
-        Dim oSite As clDet
+        Dim oSite As SiteDetail
         Dim bCodeChanged As Boolean
         Dim bSiteChanged As Boolean
         Dim bNotTerminated As Boolean
@@ -260,7 +260,7 @@ Partial Public Class frmStaffEdit_API
                 Exit Function
             End If
 
-            oSite = DirectCast(cboStore.SelectedKey, clDet)
+            oSite = DirectCast(cboStore.SelectedKey, SiteDetail)
             ' A blank code never counts as changed. Surrounding spaces are ignored when comparing
             ' with the saved code.
             bCodeChanged = txtPayrollCode.Text.Trim() <> "" AndAlso txtPayrollCode.Text.Trim() <> mOrig.ExternalPayrollCode
@@ -374,7 +374,7 @@ Partial Public Class frmStaffEdit_API
 
         If mbForEdit AndAlso mbStoreReq Then
             lKeepSites = New List(Of String)
-            lKeepSites.Add(DirectCast(cboStore.SelectedKey, clDet).SiteName)
+            lKeepSites.Add(DirectCast(cboStore.SelectedKey, SiteDetail).SiteName)
             If mbOtherStoresReq Then
                 For iOther = 0 To lvwOtherStores.CheckedItems.Count - 1
                     lKeepSites.Add(CStr(lvwOtherStores.CheckedItems(iOther).Tag))
@@ -382,8 +382,8 @@ Partial Public Class frmStaffEdit_API
             End If
             ' The store's main site is always kept, so moving to a site under the same main site
             ' never counts the main site as removed.
-            If Not lKeepSites.Contains(DirectCast(cboStore.SelectedKey, clDet).MainSiteName) Then
-                lKeepSites.Add(DirectCast(cboStore.SelectedKey, clDet).MainSiteName)
+            If Not lKeepSites.Contains(DirectCast(cboStore.SelectedKey, SiteDetail).MainSiteName) Then
+                lKeepSites.Add(DirectCast(cboStore.SelectedKey, SiteDetail).MainSiteName)
             End If
 
             lRemovedSites = modRosterPublishing._ToList(mOrig.Sites)

@@ -65,7 +65,7 @@ Partial Public Class frmStaffEdit_API
             ' AltRates is emptied and rebuilt from the grid, so rates with no grid row are
             ' dropped.
             .AltRates.Clear()
-            .LengthofWorkDayForLeave = CSng(udLengthOfDayForLeave.Value)
+            .LengthofWorkDayForLeave = CSng(updWDL.Value)
 
             If GarviDex.UseCostCentres Then
                 .CostCentre = cboCostCentre.Text
@@ -262,7 +262,7 @@ Partial Public Class frmStaffEdit_API
             End If
 
             .UseLogBook = chkUseLogBook.Checked
-            .AvgWeeklyHrs = CSng(udHrsAvg.Value)
+            .AvgWeeklyHrs = CSng(updAvgWeeklyHrs.Value)
 
         End With
 
@@ -278,10 +278,10 @@ Partial Public Class frmStaffEdit_API
         ' Without extended-edit rights, every field in this block keeps the value already on
         ' objStaff.
         If mbCanEditStaffExt Then
-            objStaff.SiteInfo(msSiteName).AlwaysShowOnEOD = chkAlwaysShowOnEOD.Checked
-            objStaff.SiteInfo(msSiteName).HideOnEOD = chkHideOnEOD.Checked
+            objStaff.SiteInfo(msSiteName).AlwaysShowOnEOD = chkAlwaysShowOnEndOfDay.Checked
+            objStaff.SiteInfo(msSiteName).HideOnEOD = chkHideOnEndOfDay.Checked
             objStaff.MaxHours.Set = chkLimitHours.Checked
-            objStaff.MinHours.Set = chkMinRosteredHours.Checked
+            objStaff.MinHours.Set = chkMinRosteredHrs.Checked
             objStaff.MaxHours.Value = CSng(updLimitHours.Value)
             objStaff.MinHours.Value = CSng(updMinHrs.Value)
             objStaff.SiteInfo(msSiteName).ExcludeFromBudget = chkExcludeFromBudgets.Checked
@@ -295,7 +295,7 @@ Partial Public Class frmStaffEdit_API
             objStaff.SiteInfo(msSiteName).HideOnPrintedRoster = chkHideOnPrintedRoster.Checked
             ' Mobile clocking is allowed if either mobile option is checked.
             objStaff.AllowMobileClock = chkMobile.Checked Or chkNewMobileApp.Checked
-            objStaff.LengthofWorkDayForLeave = CSng(udLengthOfDayForLeave.Value)
+            objStaff.LengthofWorkDayForLeave = CSng(updWDL.Value)
             objStaff.MobileClockUsername = txtMobileUsername.Text
 
             If chkNewMobileApp.Checked Then
@@ -309,7 +309,7 @@ Partial Public Class frmStaffEdit_API
 
             objStaff.MaxShiftsPerWeek.Value = CInt(updShiftPerWeek.Value)
             objStaff.MaxShiftsPerWeek.Set = chkShiftPerWeek.Checked
-            objStaff.HideFromNonAdminUsers = chkHideFromNonAdmin.Checked
+            objStaff.HideFromNonAdminUsers = HideFromNonAdminCheck.Checked
             objStaff.SiteInfo(msSiteName).ShiftTemplateStartDate = dtpStartTemplateFrom.Value
             objStaff.SiteInfo(msSiteName).ShiftTemplates = _comodMain.Clone(Of List(Of ShiftTemplate))(mStandardShifts)
 
@@ -329,12 +329,12 @@ Partial Public Class frmStaffEdit_API
             Dim objContact As Contact = If(objStaff.Contacts.Count <> 0, objStaff.Contacts(0), New Contact)
             objStaff.Contacts.Clear()
             objStaff.Contacts.Add(objContact)
-            objContact.Name = txtContactName.Text
+            objContact.Name = txtEmpContactName.Text
             objContact.Address = txtEmpContactAddress.Text
-            objContact.Email = txtContactEmail.Text
+            objContact.Email = txtEmpContactEmail.Text
             objContact.Mobile = txtEmpContactMobile.Text
-            objContact.Phone = txtContactPhone.Text
-            objContact.Relation = txtContactRelationship.Text
+            objContact.Phone = txtEmpContactPhNumber.Text
+            objContact.Relation = txtempContactRelationship.Text
 
             If GlobalSettings.MYOB.EmpJobCost Then
                 If objStaff.EmpJob Is Nothing Then
@@ -342,13 +342,13 @@ Partial Public Class frmStaffEdit_API
                 End If
                 objStaff.EmpJob.Set = chkEnableServiceItemsPerEmp.Checked
                 Try
-                    objStaff.EmpJob.Value = cboEmpJobCode.Text
+                    objStaff.EmpJob.Value = cboServiceItems.Text
                 Catch ex As Exception
                     objStaff.EmpJob.Value = ""
                 End Try
             End If
 
-            objStaff.IsSupplier = chkIsSupplier.Checked
+            objStaff.IsSupplier = chkCreateTSAsSupplier.Checked
 
             If mbIsNonPayroll AndAlso mbEntReq Then
                 Dim lstNotAllowed As New List(Of String)
@@ -443,10 +443,10 @@ Partial Public Class frmStaffEdit_API
                 ' An override flag that is set forces the same value onto every listed site.
                 With objStaff.SiteInfo(sSite)
                     If objStaff.CentralOverrides.ExcludeFromBudget Then
-                        .ExcludeFromBudget = chkOverrideExcludeFromBudgets.Checked
+                        .ExcludeFromBudget = chkOverrideExcludeFromBudgetsValue.Checked
                     End If
                     If objStaff.CentralOverrides.HideOnClockList Then
-                        .HideOnClockList = chkOverrideHideOnClockList.Checked
+                        .HideOnClockList = OverrideHideOnClockListCheck.Checked
                     End If
                 End With
             Next
@@ -461,23 +461,23 @@ Partial Public Class frmStaffEdit_API
 
             .MinHours = chkOverrideMinHoursSet.Checked
             If .MinHours Then
-                objStaff.MinHours.Set = chkOverrideMinHours.Checked
+                objStaff.MinHours.Set = chkOverrideMinHoursValue.Checked
                 objStaff.MinHours.Value = CSng(updOverrideMinHoursValue.Value)
             End If
 
             .HideFromNonAdminUsers = chkOverrideHideFromNonAdminSet.Checked
             If .HideFromNonAdminUsers Then
-                objStaff.HideFromNonAdminUsers = chkOverrideHideFromNonAdmin.Checked
+                objStaff.HideFromNonAdminUsers = OverrideHideFromNonAdminCheck.Checked
             End If
 
             .Mobile = chkOverrideMobileSet.Checked
             If .Mobile Then
-                objStaff.MobileNo = NormalizeNumber(txtOverrideMobile.Text)
+                objStaff.MobileNo = NormalizeNumber(txtOverrideMobileValue.Text)
             End If
 
             .Email = chkOverrideEmailSet.Checked
             If .Email Then
-                objStaff.Email = txtOverrideEmail.Text
+                objStaff.Email = OverrideEmailTextBox.Text
             End If
         End With
 

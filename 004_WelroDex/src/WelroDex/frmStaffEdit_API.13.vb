@@ -9,11 +9,9 @@ Partial Public Class frmStaffEdit_API
     Private Function SaveStaff(ByRef a As ObsaTo.Core.StaffListItem) As Boolean
         SaveStaff = True
         If mbForEdit Then Exit Function
-        With _comodFiles
-            If .GarviDex.Flare.APIKey = "" Then Exit Function
-            If Not .SiteSettings.StaffOnboardingEnabled Then Exit Function
-            If .GarviDex.ThisLocationIsPayrollBureau Then Exit Function
-        End With
+            If _comodFiles.GarviDex.Flare.APIKey = "" Then Exit Function
+            If Not _comodFiles.SiteSettings.StaffOnboardingEnabled Then Exit Function
+            If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then Exit Function
 
         ' During a capture, the overlay covers the form. Otherwise only the cursor changes.
         If AppSettings.ControlHelpers.CaptureInProgress Then
@@ -29,13 +27,11 @@ Partial Public Class frmStaffEdit_API
     Private Function SubmitStaffChanges(ByRef a As ObsaTo.Core.StaffListItem) As Boolean
         Dim bOK As Boolean
 
-        With _comodFiles
-            If .GarviDex.PayrollFormat = enmPayrollFormat.E_PAYROLL_CSV Then
+            If _comodFiles.GarviDex.PayrollFormat = enmPayrollFormat.E_PAYROLL_CSV Then
                 bOK = PrepareOnboardingDetails(a)
             Else
                 bOK = BeginOnboarding(a)
             End If
-        End With
 
         If bOK Then
             ' Only reached on success, after the called step has stored the new FlareId and
@@ -83,16 +79,15 @@ Partial Public Class frmStaffEdit_API
         lFlareId = 0
         bBegin = False
 
-        With _comodFiles
             ' With a centralised payroll bureau, onboarding is driven by mbOnboarding without
             ' asking the user, and never from the bureau location itself.
-            If .GarviDex.CentralisedPayrollBureau Then
-                If mbOnboarding AndAlso Not .GarviDex.ThisLocationIsPayrollBureau Then
+            If _comodFiles.GarviDex.CentralisedPayrollBureau Then
+                If mbOnboarding AndAlso Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                     bBegin = True
                 End If
             ElseIf a.SiteInfo(_siteKey).Onboarding <> 0 AndAlso a.SiteInfo(_siteKey).FlareId = 0 _
                 AndAlso a.FirstName <> "" AndAlso a.Surname <> "" AndAlso a.Email <> "" Then
-                sName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, a, Not .LocOpts.ShowSurnameLast, True, False, False, False, False, False, False)
+                sName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, a, Not _comodFiles.LocOpts.ShowSurnameLast, True, False, False, False, False, False, False)
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & sName & "", MsgBoxStyle.YesNo, "" & sName & "") = DialogResult.Yes Then
                     bBegin = True
                 End If
@@ -103,7 +98,7 @@ Partial Public Class frmStaffEdit_API
             If Not bBegin Then Return True
 
             If Not _comodMain.BridaToAPIv2_0.BeginFlareOnboarding(_comodMain.UseFlareSandbox, _siteKey, CStr(GetStaffListItemCode(a)), a.FirstName, a.Surname, a.Email,
-                                                                 GetFlareEmploymentBasis(), .GarviDex.FinishOnboardingAndSendWelcomeEmail,
+                                                                 GetFlareEmploymentBasis(), _comodFiles.GarviDex.FinishOnboardingAndSendWelcomeEmail,
                                                                  lFlareId, bResult, sStatus, sError) Then
                 ' A failed call shows the service's error and returns False, which stops
                 ' SubmitStaffChanges from writing the record.
@@ -116,12 +111,11 @@ Partial Public Class frmStaffEdit_API
             a.SiteInfo(_siteKey).FlareId = lFlareId
             a.SiteInfo(_siteKey).Onboarding = ObsaTo.Core.OnboardingStatus.ONBOARDED
 
-            If .GarviDex.OpenFlareOnceOnboarded Then
+            If _comodFiles.GarviDex.OpenFlareOnceOnboarded Then
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.YesNo, "") = DialogResult.Yes Then
                     Process.Start("")
                 End If
             End If
-        End With
 
         Return True
     End Function
@@ -135,9 +129,8 @@ Partial Public Class frmStaffEdit_API
         Dim sName As String
 
         ConfirmOnboarding = True
-        With _comodFiles
-            If .GarviDex.Flare.APIKey = "" Then Exit Function
-            If Not .SiteSettings.StaffOnboardingEnabled Then Exit Function
+            If _comodFiles.GarviDex.Flare.APIKey = "" Then Exit Function
+            If Not _comodFiles.SiteSettings.StaffOnboardingEnabled Then Exit Function
 
             oLookup = New ApiLookupState(oLookup)
             oLookup.OwnerForm = Me
@@ -147,20 +140,20 @@ Partial Public Class frmStaffEdit_API
             ' stored record.
             _comodSerialise.ReadStaffAPI2_0(Me, _siteKey, msSiteName, oLookup.EditedStaff, oLookup.OriginalStaff, True)
 
-            sName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, a, Not .LocOpts.ShowSurnameLast, False,
-                                                                                .GarviDex.PayrollFormat = enmPayrollFormat.XERO_API,
+            sName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, a, Not _comodFiles.LocOpts.ShowSurnameLast, False,
+                                                                                _comodFiles.GarviDex.PayrollFormat = enmPayrollFormat.XERO_API,
                                                                                 False, False, False, False, False)
             ' The XERO_API flag passed here matches the one used to build sName, so the name
             ' format and the lookup agree. An index of -1 means the person was not found, and the
             ' method returns True without acting.
             oLookup.StaffIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(_siteKey, oLookup.OriginalStaff, sName, False, True,
-                                                                            .GarviDex.PayrollFormat = enmPayrollFormat.XERO_API,
+                                                                            _comodFiles.GarviDex.PayrollFormat = enmPayrollFormat.XERO_API,
                                                                             False, "", False)
             If oLookup.StaffIndex = -1 Then Exit Function
 
-            If .GarviDex.CentralisedPayrollBureau Then
+            If _comodFiles.GarviDex.CentralisedPayrollBureau Then
                 If Not mbOnboarding Then Exit Function
-                If .GarviDex.ThisLocationIsPayrollBureau Then Exit Function
+                If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then Exit Function
 
                 oMessage = New ApiMessageState(oMessage)
                 oMessage.Context = oLookup
@@ -190,9 +183,9 @@ Partial Public Class frmStaffEdit_API
                 If oLookup.OriginalStaff.Items(oLookup.StaffIndex).Email = "" Then Exit Function
 
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me,
-                        "" & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, oLookup.OriginalStaff.Items(oLookup.StaffIndex), Not .LocOpts.ShowSurnameLast, True, False, False, False, False, False, False) & "",
+                        "" & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, oLookup.OriginalStaff.Items(oLookup.StaffIndex), Not _comodFiles.LocOpts.ShowSurnameLast, True, False, False, False, False, False, False) & "",
                         MsgBoxStyle.YesNo,
-                        "" & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, oLookup.OriginalStaff.Items(oLookup.StaffIndex), Not .LocOpts.ShowSurnameLast, True, False, False, False, False, False, False) & "") <> DialogResult.Yes Then
+                        "" & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(_siteKey, oLookup.OriginalStaff.Items(oLookup.StaffIndex), Not _comodFiles.LocOpts.ShowSurnameLast, True, False, False, False, False, False, False) & "") <> DialogResult.Yes Then
                     Exit Function
                 End If
 
@@ -212,7 +205,6 @@ Partial Public Class frmStaffEdit_API
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, oSave.Message, MsgBoxStyle.OkOnly, Nothing)
                 End If
             End If
-        End With
     End Function
 
 End Class

@@ -156,9 +156,9 @@ Partial Public Class frmStaffEdit_API
                 Me.mOrig.Code, _
                 psite, _
                 Me.lvwAccruals.SelectedItems(0).Text, _
-                Me.dteStart.Text, _
+                Me.dteStart.Value, _
                 oAcc, _
-                Me.dteAccrueAsAt.Text _
+                Me.dteAccrueAsAt.Value _
                 ) With {.StartPosition = FormStartPosition.CenterParent}) _
                 .ShowDialog(Me)
             End Using
@@ -171,7 +171,7 @@ Partial Public Class frmStaffEdit_API
             Me.lvwAccruals.SelectedItems(0).Text, _
             Me.dteStart.Value, _
             oAcc, _
-            Me.dteAccrueAsAt.Text _
+            Me.dteAccrueAsAt.Value _
             )) _
             .ShowDialog(Me)
         End If

@@ -71,7 +71,7 @@ Partial Public Class frmStaffEdit_API
 
     Private Sub ResetTemplateSelection(sender As Object, e As EventArgs)
         If _comodFiles.GarviDex.ThisLocationIsPayrollBureau = True Then Exit Sub ' no need to adjust templates for users
-        If Me.tabMain.SelectedTab.Text = StringTable.StringTable.GetMessageText(417336) Then
+        If Me.tbcMain.SelectedTab.Text = StringTable.StringTable.GetMessageText(417336) Then
             ' Setting index 0 throws if the list holds no items.
             Me.cbTemplateName.SelectedIndex = 0
         End If
@@ -103,7 +103,7 @@ Partial Public Class frmStaffEdit_API
         TimeStripControl.Parent = Me.pnlLeaveStrips
 
         'Date Ranges for roster Backup
-        Sun = DateTimePicker4.Value
+        Sun = dtpStartTemplateFrom.Value
         ' Steps back one day at a time and stops only when a date formats the same as the first
         ' timesheet start date under this pattern; if none ever does, the loop does not end.
         While Sun.ToString(StringTable.StringTable.GetMessageText(52292)) <> _comodFiles.SiteSettings.StartDateOfFirstTimesheet.ToString(StringTable.StringTable.GetMessageText(52292))
@@ -170,7 +170,7 @@ Partial Public Class frmStaffEdit_API
         WhichDay = CInt(DayStrip.Name.Split("_"c)(1))
         SelectionLength = 0
 
-        For l = 0 To DayStrip.RosterSplitCount - 1
+        For l = 0 To DayStrip.SplitCount - 1
             'add up leave hours
             SelectionLength = SelectionLength + CallByName(CallByName(CallByName(DayStrip.ShiftRef, StringTable.StringTable.GetMessageText(304364), CallType.Get, l), StringTable.StringTable.GetMessageText(304380), CallType.Get) -
                                                            CallByName(CallByName(DayStrip.ShiftRef, StringTable.StringTable.GetMessageText(304364), CallType.Get, l), StringTable.StringTable.GetMessageText(63434), CallType.Get),

@@ -34,11 +34,11 @@ Partial Public Class frmStaffEdit_API
             day_idx = CInt(mRosters(x).Tag)
             shift_day = New ShiftTemplate.Day
 
-            For y As Integer = 0 To mRosters(x).SplitData.Count - 1
+            For y As Integer = 0 To mRosters(x).SplitCount - 1
 
                 new_split = New ShiftTemplate.Split
-                new_split.Department = mRosters(x).SplitData(y).Department
-                new_split.Role = mRosters(x).SplitData(y).Role
+                new_split.Department = mRosters(x).Department(y)
+                new_split.Role = mRosters(x).RoleType(y)
                 ' Department and Role come from SplitData but times from ShiftRef.Splits, so both
                 ' lists must hold the same splits in the same order.
                 new_split.Span.StartTime.Hour = CInt(mRosters(x).ShiftRef.Splits(y).StartTime.Hour)
@@ -85,7 +85,7 @@ Partial Public Class frmStaffEdit_API
         day_names = New List(Of String)
         week_no = CInt(cbTemplateName.Text.Substring(cbTemplateName.Text.IndexOf("Week") + 5, cbTemplateName.Text.Length - (cbTemplateName.Text.IndexOf("Week") + 5)))
 
-        start_date = dtpStartDate.Value.AddDays(-7)
+        start_date = dtpStartTemplateFrom.Value.AddDays(-7)
 
         ' Dates are compared as formatted strings so the time of day is ignored. This walks back a
         ' day at a time to the first timesheet start date.
@@ -117,7 +117,7 @@ Partial Public Class frmStaffEdit_API
                 ' BuildStandardShifts.
                 day_idx = display_days.Keys(x)
                 mRosters(x).Tag = day_idx
-                mRosters(x).UpdateInitDate2(start_date.AddDays(x))
+                mRosters(x).UpdateInitDate(start_date.AddDays(x))
                 mRosters(x).ShiftRef = New Roster.Shift
 
                 display_day = display_days(day_idx)
@@ -147,7 +147,7 @@ Partial Public Class frmStaffEdit_API
                 display_day = Nothing
 
                 ' hours totals here
-                total_hours = mRosters(x).Minutes / 60
+                total_hours = mRosters(x).GetTotalMinutes() / 60
 
                 ' A day with no hours shows a blank total rather than a zero. 450 minutes shows as
                 ' 7.5.
@@ -238,7 +238,7 @@ Partial Public Class frmStaffEdit_API
 
     Protected Overridable Function LeaveTabIsSelected() As Boolean
         ' The tab is matched on its caption, so renaming the tab makes this always false.
-        Return tcStaffEdit.SelectedTab.Text = "Accrual and Entitlement"
+        Return tbcMain.SelectedTab.Text = "Accrual and Entitlement"
     End Function
 
 End Class

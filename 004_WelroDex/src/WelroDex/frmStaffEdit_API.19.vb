@@ -251,7 +251,7 @@ Partial Public Class frmStaffEdit_API
 
             Call SetStartPosition(frm, FormStartPosition.CenterParent)
             Call SetOwnerEX(frm, Me)
-            frm.chkDoNotSend.Enabled = True
+            frm.chkDoNotSendToCentral.Enabled = True
             frm.pnlReview.Visible = False
             SkinModule.SkinFormAndFitScreen(frm, True)
             frm.ShowDialog(Me)

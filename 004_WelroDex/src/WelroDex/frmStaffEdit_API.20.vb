@@ -9,10 +9,10 @@ Partial Public Class frmStaffEdit_API
 	Private Sub chkOverrideEmailSet_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 		' Validation runs only when the override is switched on and some text has been entered.
 		If (chkOverrideEmailSet.Checked) Then
-			If (txtOverrideEmailValue.Text <> "") Then
-				If (ValidateOnboardingValue(txtOverrideEmailValue.Text) = False) Then
+			If (OverrideEmailTextBox.Text <> "") Then
+				If (ValidateOnboardingValue(OverrideEmailTextBox.Text) = False) Then
 					MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Override Email field can't be empty.", MsgBoxStyle.Critical, StringTable.StringTable.GetMessageText(424738))
-					txtOverrideEmailValue.Focus()
+					OverrideEmailTextBox.Focus()
 				End If
 			End If
 		End If

@@ -5,6 +5,18 @@ Partial Public Class frmStaffEdit_API
     Private Class HoursTotal
         Public DailyHours As Single()
 
+        ''' <summary>
+        ''' Takes the 14 daily amounts in minutes, as the staff record and the manual hours dialog
+        ''' hold them, and keeps them in hours: 450 gives 7.5.
+        ''' </summary>
+        Public Sub New(ByVal DailyMinutes As Single())
+            ReDim DailyHours(13)
+            Dim i As Integer
+            For i = 0 To 13
+                DailyHours(i) = DailyMinutes(i) / 60
+            Next
+        End Sub
+
         Public Function GetDailyMinutes() As Single()
             ' Converts all 14 days whatever the timesheet type, so DailyHours needs 14 entries;
             ' 7.5 hours gives 450.

@@ -26,6 +26,45 @@ Partial Public Class frmStaffEdit_API
         End Sub
     End Class
 
+    ''' <summary>
+    ''' The staff lists read for the onboarding check and the index of the person found in them,
+    ''' shared by the save and message states that run the onboarding call off the UI thread.
+    ''' </summary>
+    Friend NotInheritable Class ApiLookupState
+        Public OwnerForm As frmStaffEdit_API
+        Public EditedStaff As ObsaTo.Core.StaffList
+        Public OriginalStaff As ObsaTo.Core.StaffList
+        Public StaffIndex As Integer = -1
+
+        Public Sub New(other As frmStaffEdit_API.ApiLookupState)
+            If other Is Nothing Then
+                Return
+            End If
+            OwnerForm = other.OwnerForm
+            EditedStaff = other.EditedStaff
+            OriginalStaff = other.OriginalStaff
+            StaffIndex = other.StaffIndex
+        End Sub
+    End Class
+
+    Partial Friend NotInheritable Class ApiSaveState
+        Public Status As String
+
+        ''' <summary>
+        ''' As ApiMessageState: Context is not copied, and Nothing leaves every field at its default.
+        ''' </summary>
+        Public Sub New(other As frmStaffEdit_API.ApiSaveState)
+            If other Is Nothing Then
+                Return
+            End If
+            FlareId = other.FlareId
+            Created = other.Created
+            ErrorMessage = other.ErrorMessage
+            Message = other.Message
+            Status = other.Status
+        End Sub
+    End Class
+
     Friend NotInheritable Class ApiMessageState
         Public FlareId As Long
         Public Created As Boolean

@@ -177,7 +177,7 @@ Partial Public Class frmStaffEdit_API : Inherits System.Windows.Forms.Form
                     GetRatesGrid(Me).Visible = False
                     Me.chkExcludeFromBudgets.Visible = False
                 End If
-                Me.chkHideFromNonAdminUsers.Enabled = False
+                Me.HideFromNonAdminCheck.Enabled = False
             End If
         End If
 
@@ -190,19 +190,19 @@ Partial Public Class frmStaffEdit_API : Inherits System.Windows.Forms.Form
     End Sub
 
     Protected Overridable Sub DisableControlsUnavailableAtSiteUnderCentral(ByVal AccrualsMaintainedAtSite As Boolean)
-        SelectiveDisable(Me, {Me.grpGeneral, Me.tbcMain, Me.btnOK, GetBtnCancel(Me)})
+        SelectiveDisable(Me, New Control() {Me.grpGeneral, Me.tbcMain, Me.btnOK, GetBtnCancel(Me)})
 
         ' When accruals are kept at the site, the label and start date are added to the controls
         ' passed to SelectiveDisable.
         If AccrualsMaintainedAtSite Then
-            SelectiveDisable(Me.grpGeneral, {GetLblDisplayName(Me), GetTxtDisplayName(Me), GetEmailLabel(Me), GetTxtEmail(Me), GetTxtMobile(Me), GetLabel2(Me), GetDteStart(Me)})
+            SelectiveDisable(Me.grpGeneral, New Control() {GetLblDisplayName(Me), GetTxtDisplayName(Me), GetEmailLabel(Me), GetTxtEmail(Me), GetTxtMobile(Me), GetLabel2(Me), GetDteStart(Me)})
         Else
-            SelectiveDisable(Me.grpGeneral, {Me.lblDisplayName, GetTxtDisplayName(Me), Me.lblEmail, GetTxtEmail(Me), Me.txtMobile})
+            SelectiveDisable(Me.grpGeneral, New Control() {Me.lblDisplayName, GetTxtDisplayName(Me), Me.EmailLabel, GetTxtEmail(Me), Me.txtMobile})
         End If
 
         SelectiveDisable(Me.tabPayDetails, {GetUpdMinHrs(Me), GetUpdLimitHours(Me), Me.chkLimitHours, GetMinRosteredHoursCheck(Me), GetLimitHoursLabel(Me), GetMinRosteredHoursLabel(Me), Me.updLimitHours, Me.updMinHrs, GetDepartmentLabel(Me), Me.cboDepartment, Me.grdDepts, Me.lblWDL, GetWdlHoursLabel(Me), GetWdlUpDown(Me)})
         SelectiveDisable(Me.tabAllow, Nothing)
-        SelectiveDisable(Me.pnlWhereToShow, {Me.chkExcludeFromBudgets, GetHideOnClockListCheck(Me), Me.chkHideOnPrintedRoster, GetUsePasswordCheck(Me), GetChkMobile(Me), GetHideFromNonAdminCheckBox(Me)})
+        SelectiveDisable(Me.pnlWhereToShow, New Control() {Me.chkExcludeFromBudgets, GetHideOnClockListCheck(Me), Me.chkHideOnPrintedRoster, GetUsePasswordCheck(Me), GetChkMobile(Me), GetHideFromNonAdminCheckBox(Me)})
     End Sub
 
     Protected Overridable Sub DisableControlsUnavailableToSites()

@@ -662,7 +662,7 @@ Partial Public Class frmStaffEdit_API
             ' role allows booking and the site has no leave template in use.
             RemoveTabPage(GetTabPages(GetMainTabControl(Me)), tabLeaveTemplate)
             SetCheckBoxChecked(GetHideFromNonAdminCheckBox(Me), mOrig.HideFromNonAdminUsers)
-            mStandardShifts = _comodMain.Clone(Of List(Of ShiftTemplate))(RosterRules2.StaffRosterHelpers.GetStaffShiftTemplates(msSiteName, mOrig.Code))
+            mStandardShifts = _comodMain.Clone(Of List(Of ShiftTemplate))(RosterRules2.StaffRosterHelpers.GetShiftTemplatesForStaff(msSiteName, mOrig.Code))
 
             ' With no templates, or if the stored start date cannot be read, the template start
             ' date is today.
@@ -730,12 +730,12 @@ Partial Public Class frmStaffEdit_API
         If mOrig.SiteInfo.Count > 0 Then
             SetCheckBoxChecked(GetOverrideHideOnClockListCheckBox(Me), mOrig.SiteInfo(mOrig.SiteInfo.Keys(0)).HideOnClockList)
         Else
-            chkOverrideHideOnClockListValue.Checked = False
+            OverrideHideOnClockListCheck.Checked = False
         End If
         chkOverrideMobileSet(False) = mOrig.CentralOverrides.Mobile
         DirectCast(GetOverrideMobileTextBox(Me), TextBox).Text = FormatMobile(mOrig.MobileNo)
         DirectCast(GetChkOverrideEmailSet(Me), uctGroupCheck)(False) = mOrig.CentralOverrides.Email
-        txtOverrideEmailValue.Text = mOrig.Email
+        OverrideEmailTextBox.Text = mOrig.Email
         ' The central override flags and values must all be set before this call.
         ApplyCentralOverrides()
         ' Reassigned after ApplyCentralOverrides so the final value is always
@@ -764,7 +764,7 @@ Partial Public Class frmStaffEdit_API
         End If
 
         If DirectCast(GetChkOverrideHideFromNonAdminSet(Me), uctGroupCheck)(False) Then
-            SetControlEnabled(chkHideFromNonAdminUsers, False)
+            SetControlEnabled(HideFromNonAdminCheck, False)
             SetCheckBoxChecked(GetHideFromNonAdminCheckBox(Me), mOrig.HideFromNonAdminUsers)
         End If
 

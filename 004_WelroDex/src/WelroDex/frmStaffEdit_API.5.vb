@@ -58,7 +58,7 @@ Partial Public Class frmStaffEdit_API
         Dim c As Control = tabAccruals
         ' Everything on the accruals tab is disabled except the as-at date picker and the print
         ' button, so figures can still be viewed and printed.
-        SelectiveDisable(c, New Control() {dtpAccrueAsAt, btnPrintAccruals})
+        SelectiveDisable(c, New Control() {dteAccrueAsAt, btnPrintAccruals})
         Me.tabAccruals = c
     End Sub
 
@@ -69,39 +69,39 @@ Partial Public Class frmStaffEdit_API
         ' Each block clears the override tick and puts back the stored value. Site-level values
         ' are read from the first SiteInfo entry, so at least one entry must exist.
         If mOrig.CentralOverrides.ExcludeFromBudget = True Then
-            chkOverrideExcludeFromBudgetsSet._Checked(False) = False
+            chkOverrideExcludeFromBudgetsSet.Checked(False) = False
             chkExcludeFromBudgets.Checked = mOrig.SiteInfo(mOrig.SiteInfo.Keys(0)).ExcludeFromBudget
         End If
 
         If mOrig.CentralOverrides.MaxHours = True Then
-            chkOverrideLimitHoursSet._Checked(False) = False
-            chkLimitHours._Checked(False) = mOrig.MaxHours.Set
+            chkOverrideLimitHoursSet.Checked(False) = False
+            chkLimitHours.Checked(False) = mOrig.MaxHours.Set
             updLimitHours.Value = mOrig.MaxHours.Value
         End If
 
         If mOrig.CentralOverrides.MinHours = True Then
-            chkOverrideMinHoursSet._Checked(False) = False
-            chkMinRosteredHours._Checked(False) = mOrig.MinHours.Set
+            chkOverrideMinHoursSet.Checked(False) = False
+            chkMinRosteredHrs.Checked(False) = mOrig.MinHours.Set
             updMinHrs.Value = mOrig.MinHours.Value
         End If
 
         If mOrig.CentralOverrides.HideFromNonAdminUsers = True Then
-            chkOverrideHideFromNonAdminSet._Checked(False) = False
-            chkHideFromNonAdminUsers.Checked = mOrig.HideFromNonAdminUsers
+            chkOverrideHideFromNonAdminSet.Checked(False) = False
+            HideFromNonAdminCheck.Checked = mOrig.HideFromNonAdminUsers
         End If
 
         If mOrig.CentralOverrides.HideOnClockList = True Then
-            chkOverrideHideOnClockListSet._Checked(False) = False
-            chkHideFromNonAdminUsers.Checked = mOrig.SiteInfo(mOrig.SiteInfo.Keys(0)).HideOnClockList
+            chkOverrideHideOnClockListSet.Checked(False) = False
+            chkHideOnClockList.Checked = mOrig.SiteInfo(mOrig.SiteInfo.Keys(0)).HideOnClockList
         End If
 
         If mOrig.CentralOverrides.Mobile = True Then
-            chkOverrideMobileSet._Checked(False) = False
+            chkOverrideMobileSet.Checked(False) = False
             txtMobile.Text = FormatMobile(mOrig.MobileNo)
         End If
 
         If mOrig.CentralOverrides.Email = True Then
-            chkOverrideEmailSet._Checked(False) = False
+            chkOverrideEmailSet.Checked(False) = False
             txtEmail.Text = mOrig.Email
         End If
 
@@ -161,8 +161,8 @@ Partial Public Class frmStaffEdit_API
                 grdDepts.usrRows.Add(Nothing, New Object() {n,
                                                              StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.IsInDepartment(mOrig, msSiteName, n, _comodFiles.GarviDex)})
                 ' The new row is the last one, so its index is the row count minus one.
-                grdDepts.rows(grdDepts.usrRows.Count - 1).BackColour = bc
-                grdDepts.rows(grdDepts.usrRows.Count - 1).ForeColour = fc
+                grdDepts.rows(grdDepts.usrRows.Count - 1).DefaultCellStyle.BackColor = bc
+                grdDepts.rows(grdDepts.usrRows.Count - 1).DefaultCellStyle.ForeColor = fc
             End If
 
         Next

@@ -119,7 +119,7 @@ Partial Public Class frmStaffEdit_API
 
     Protected Overridable Sub SetEntitlementVisibility(Visible As Boolean)
 
-        tabEntitlement.Visible = Visible
+        lvwEntitlements.Visible = Visible
 
     End Sub
 

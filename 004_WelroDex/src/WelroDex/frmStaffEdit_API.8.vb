@@ -74,7 +74,7 @@ Partial Public Class frmStaffEdit_API
                 If mbStoreReq Then
                     strRate = ""
                     If cboStore.SelectedKey Is Nothing = False Then
-                        strRate = CType(cboStore.SelectedKey, SiteDetail).Store
+                        strRate = CType(cboStore.SelectedKey, SiteDetail).SiteName
                     End If
 
                     ' With no store selected the employee's accruals are not read, and only the

@@ -292,14 +292,6 @@ Partial Public Class frmStaffEdit_API
         Return Global.WelroDex.frmRGMultiSiteTimeSheet.FindPayLevelIndex(payLevels, awardName, levelName, siteId)
     End Function
 
-    Friend Shared Function GetCellTag(ByVal a As Object) As Object
-        Return Global.RosterPrinting2.RosterPrintHelper.GetCellTag(a)
-    End Function
-
-    Friend Shared Function GetCellValue(ByVal a As Object) As Object
-        Return Global.RosterPrinting2.RosterPrintHelper.GetCellValue(a)
-    End Function
-
     Friend Shared Function GetComboItems(ByVal target As Object) As Object
         Return Global.WelroDex.frmLorvoNoConfig.GetComboItems(target)
     End Function
@@ -1063,5 +1055,101 @@ Partial Public Class frmStaffEdit_API
     Friend Shared Sub SetGridSelectionMode(ByVal target As Object, ByVal value As C1.Win.C1FlexGrid.SelectionModeEnum)
         DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).SelectionMode = value
     End Sub
+
+    Friend Shared Function GetSortedComboSelectedKey(ByVal target As Object) As Object
+        Return DirectCast(target, uctSortedCombo).SelectedKey
+    End Function
+
+    Friend Shared Function GetUctDateValue(ByVal target As Object) As Object
+        Return DirectCast(target, uctDate).Value
+    End Function
+
+    Friend Shared Function GetUsrColumns(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid).usrColumns
+    End Function
+
+    Friend Shared Function GetUsrRows(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid).usrRows
+    End Function
+
+    Friend Shared Sub SetDateValue(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctDate).Value = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Sub SetSortedComboText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctSortedCombo).Text = DirectCast(value, String)
+    End Sub
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function GetGridValue(ByVal grid As Object, ByVal col As Integer, ByVal row As Integer) As Object
+        Return DirectCast(grid, Global.WelroDex.uctGrid).usrCells(col, row)
+    End Function
+
+    Friend Shared Function GetUsrColumn(ByVal grid As Object, ByVal index As Integer) As Object
+        Return DirectCast(grid, Global.WelroDex.uctGrid).usrColumns(index)
+    End Function
+
+    Friend Shared Function GetUsrRowAt(ByVal grid As Object, ByVal index As Integer) As Object
+        Return DirectCast(grid, Global.WelroDex.uctGrid).usrRows(index)
+    End Function
+
+    Friend Shared Function IsAdministrator(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function AddDataColumn(ByVal columns As Object, ByVal columnName As Object, ByVal columnType As Object) As Object
+        Return DirectCast(columns, DataColumnCollection).Add(CStr(columnName), DirectCast(columnType, Type))
+    End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Function GetPayrollPassword(ByVal settings As Object) As Object
+        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).Password
+    End Function
+
+    Friend Shared Function GetRowTag(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid.rowInfo).Tag
+    End Function
+
+    Friend Shared Function IsAllowed(ByVal access As Object, ByVal action As Global.WelroDex.enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, action)
+    End Function
+
+    Friend Shared Sub SetCellInfoValue(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctGrid.cellInfo).Value = value
+    End Sub
+
+    Friend Shared Sub SetCellReadOnly(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid.cellInfo).ReadOnly = value
+    End Sub
+
+    Friend Shared Sub SetColumnInfoVisible(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid.columnInfo).Visible = value
+    End Sub
+
+    Friend Shared Function ShowDialogOwned(ByVal form As Object, ByVal owner As Object) As DialogResult
+        Return DirectCast(form, Form).ShowDialog(DirectCast(owner, IWin32Window))
+    End Function
+
+    Friend Shared Function AddDataRow(ByVal rows As Object, ByVal values As Object) As Object
+        Return DirectCast(rows, DataRowCollection).Add(DirectCast(values, Object()))
+    End Function
+
+    Friend Shared Function GetGridRow(ByVal rows As Object, ByVal index As Integer) As Object
+        Return DirectCast(rows, DataGridViewRowCollection)(index)
+    End Function
+
+    Friend Shared Function GetCellTag(ByVal target As Object) As Object
+        Return DirectCast(target, uctGrid.cellInfo).Tag
+    End Function
+
+    Friend Shared Function GetCellValue(ByVal target As Object) As Object
+        Return Global.WelroDex.frmImportStaff_API.GetCellValue(target)
+    End Function
 End Class
 End Namespace

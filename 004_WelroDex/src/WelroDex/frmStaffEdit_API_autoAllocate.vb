@@ -67,7 +67,7 @@ Partial Public Class frmStaffEdit_API
     Private Sub EditShiftTemplate(sender As System.Object, e As System.EventArgs)
         ' Editing is only offered when more than one template exists.
         If cbTemplateName.Items.Count > 1 Then
-            If New frmEmployeeOrWeekChooser(True, mFullStaffList, mStaffMemberToChange.DisplayName, CType(cbTemplateName.Text.Substring(cbTemplateName.Text.IndexOf("Monday") + 5, cbTemplateName.Text.Length - (cbTemplateName.Text.IndexOf("Monday") + 5)), Integer), mStandardShifts, Me).ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            If New frmEmployeeOrWeekChooser(True, mFullStaffList, mStaffMemberToChange.Code, CType(cbTemplateName.Text.Substring(cbTemplateName.Text.IndexOf("Monday") + 5, cbTemplateName.Text.Length - (cbTemplateName.Text.IndexOf("Monday") + 5)), Integer), mStandardShifts, Me).ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
                 Call PopulateRosterStrips()
 
@@ -76,7 +76,7 @@ Partial Public Class frmStaffEdit_API
     End Sub
 
     Private Sub AddShiftTemplate(sender As System.Object, e As System.EventArgs) Handles btnCopyFromEmployee.Click
-        If New frmEmployeeOrWeekChooser(False, mFullStaffList, mStaffMemberToChange.DisplayName, CType(cbTemplateName.Text.Substring(cbTemplateName.Text.IndexOf("Monday") + 5, cbTemplateName.Text.Length - (cbTemplateName.Text.IndexOf("Monday") + 5)), Integer), mStandardShifts, Me).ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If New frmEmployeeOrWeekChooser(False, mFullStaffList, mStaffMemberToChange.Code, CType(cbTemplateName.Text.Substring(cbTemplateName.Text.IndexOf("Monday") + 5, cbTemplateName.Text.Length - (cbTemplateName.Text.IndexOf("Monday") + 5)), Integer), mStandardShifts, Me).ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
             Call PopulateRosterStrips()
 

@@ -102,5 +102,13 @@ Partial Public Class frmTSShiftPopup
     Friend Shared Function GetStaffCode(ByVal target As Object) As Object
         Return DirectCast(target, ObsaTo.Core.StaffListItem).OldStaffCode
     End Function
+
+    Friend Shared Sub SetTitleBarButtonHoverBackground(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewTitleBar).ButtonHoverBackground = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarHighlightOnClick(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, NewTitleBar).HighlightOnClick = value
+    End Sub
 End Class
 End Namespace

@@ -244,5 +244,13 @@ Partial Public Class frmUserSetup
     Friend Shared Sub SetVisible(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, Control).Visible = value
     End Sub
+
+    Friend Shared Function GetComboItemIndex(ByVal items As Object, ByVal item As Object) As Integer
+        Return DirectCast(items, ComboBox.ObjectCollection).IndexOf(item)
+    End Function
+
+    Friend Shared Sub RemoveComboItemAt(ByVal items As Object, ByVal index As Integer)
+        DirectCast(items, ComboBox.ObjectCollection).RemoveAt(index)
+    End Sub
 End Class
 End Namespace

@@ -126,7 +126,7 @@ Partial Public Class frmViewTimesheet
             newstaffrow = New StaffDayGrid(dtData.Staff, dtData.Rows(r).StaffCode)
             ' Days run 0 to 13 for a fortnightly timesheet and 0 to 6 for a weekly one.
             For d = 0 To If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)
-                newstaffrow.DayDifferences(d) = CompareDayColumns(dtData.Columns, dtData.Rows(r).Days(d), dtDataSaved.Columns, dtDataSaved.Rows(r).Days(d))
+                newstaffrow.Ords(d) = CompareDayColumns(dtData.Columns, dtData.Rows(r).Days(d), dtDataSaved.Columns, dtDataSaved.Rows(r).Days(d))
             Next
             staffGroup.Rows.Add(newstaffrow)
         Next

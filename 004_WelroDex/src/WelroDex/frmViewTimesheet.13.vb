@@ -16,6 +16,13 @@ Partial Public Class frmViewTimesheet
         Public OriginalMinutes As Long
         Public NewMinutes As Long
 
+        Sub New(ByVal Key As String, ByVal Label As String, ByVal OriginalMinutes As Long, ByVal NewMinutes As Long)
+            Me.Key = Key
+            Me.Label = Label
+            Me.OriginalMinutes = OriginalMinutes
+            Me.NewMinutes = NewMinutes
+        End Sub
+
         Function ResolveLabel() As String
             If Key = "" Then
                 Return Label

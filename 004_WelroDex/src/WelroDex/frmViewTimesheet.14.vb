@@ -95,7 +95,7 @@ Partial Public Class frmViewTimesheet
                 HasEntries = False
                 ' Assumes every row has fourteen day lists, one per day of the period.
                 For I3 As Integer = 0 To 13
-                    If Rows(I2).DayEntries(I3).Count > 0 Then
+                    If Rows(I2).Ords(I3).Count > 0 Then
                         HasEntries = True
                         Exit For
                     End If
@@ -114,8 +114,8 @@ Partial Public Class frmViewTimesheet
 
             For I1 As Integer = 0 To Rows.Count - 1
                 For I2 As Integer = 0 To 13
-                    For I3 As Integer = 0 To Rows(I1).DayEntries(I2).Count - 1
-                        With Rows(I1).DayEntries(I2)(I3)
+                    For I3 As Integer = 0 To Rows(I1).Ords(I2).Count - 1
+                        With Rows(I1).Ords(I2)(I3)
                             ' Keys and labels share one list, so a key equal to some label appears
                             ' once. Empty strings are skipped, and order is first-seen.
                             If .Key <> "" AndAlso stT.Contains(.Key) = False Then stT.Add(.Key)
@@ -162,7 +162,7 @@ Partial Public Class frmViewTimesheet
                     End If
                     With Rows(RowIndex)
                         For I3 As Integer = 0 To 13
-                            MergeEntries(.DayEntries(I3), List1(I1).Rows(I4).DayEntries(I3))
+                            MergeEntries(.Ords(I3), List1(I1).Rows(I4).Ords(I3))
                         Next
                     End With
                 Next

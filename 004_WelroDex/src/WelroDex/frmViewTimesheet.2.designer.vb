@@ -5,7 +5,7 @@ Partial Class frmViewTimesheet
     Protected WithEvents lvwWeeks As System.Windows.Forms.ListView
     Protected WithEvents pnlStep1 As System.Windows.Forms.Panel
     Protected WithEvents lvwNames As System.Windows.Forms.ListView
-    Protected WithEvents _grd2Weeks As System.Windows.Forms.DataGridView
+    Protected WithEvents grd2Weeks As System.Windows.Forms.DataGridView
     Protected WithEvents tabWeek1 As System.Windows.Forms.TabPage
     Protected WithEvents tabWeek2 As System.Windows.Forms.TabPage
     Protected WithEvents lvwStores As System.Windows.Forms.ListView
@@ -15,6 +15,6 @@ Partial Class frmViewTimesheet
     Protected WithEvents Label1 As System.Windows.Forms.Label
     Protected WithEvents dtpFrom As System.Windows.Forms.DateTimePicker
     Protected WithEvents tabWeek1Only As System.Windows.Forms.TabPage
-    Protected WithEvents _TabPage3 As System.Windows.Forms.TabPage
+    Protected WithEvents TabPage3 As System.Windows.Forms.TabPage
 End Class
 End Namespace

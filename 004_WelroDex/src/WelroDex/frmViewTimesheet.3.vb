@@ -27,7 +27,7 @@ Partial Public Class frmViewTimesheet
         mbShowSurnameLast = ShowSurnameLast
         _isLoadingData = SortByPayrollCode
         msStaffCode = StaffCode
-        miStaffIndex = mStaff.FindStaffIndexByCodeAndSite(msStaffCode, True)
+        miStaffIndex = mStaff.IndexOf(msStaffCode, True)
         msFullSiteName = GarviDex.GetFullSiteName(msSiteName)
         mtStartDate = msubUse.TimeSheetStartDate
 
@@ -130,8 +130,8 @@ Partial Public Class frmViewTimesheet
         Loop
         ' The range is inclusive, so subtracting 13 or 6 days gives 14 or 7 days. For example, if
         ' the period ends on Sunday the 21st, a fortnight starts on Monday the 8th.
-        dtpFromDate.Value = tStartDate.AddDays(If(GarviDex.FortnightlyTimesheet, -13, -6))
-        dtpToDate.Value = tStartDate
+        dtpFrom.Value = tStartDate.AddDays(If(GarviDex.FortnightlyTimesheet, -13, -6))
+        dtpTo.Value = tStartDate
 
         For iStreet = 0 To 6
             ' Rows are 36 pixels apart from a top of 40, so row 3 sits at 148.

@@ -2,6 +2,11 @@ Namespace WelroDex
 Partial Public Class frmViewTimesheet
     Inherits System.Windows.Forms.Form
 
+    ' Cell formats of the breakdown grid: hours worked, hours to two places, and a day's short date.
+    Private Const fgCWORKED As String = "0.00"
+    Private Const fgCDEC2 As String = "0.00"
+    Private Const fgCDAYDATESIMPLE As String = "ddd d/MM"
+
 
 #Region " Submitted Timesheet "
     ''' <summary>
@@ -125,7 +130,7 @@ Partial Public Class frmViewTimesheet
                         ' Role columns are read from the day's role splits. Other columns come
                         ' from the row's split minutes, and only when a row is selected.
                         If Me.msubUse.Columns(workFlexIndex).AssignAsRole Then
-                            tmpClock = day.GetRoleSplitTimeAny(Me.msubUse.Columns(workFlexIndex).Name, False)
+                            tmpClock = day.RoleMinutes(Me.msubUse.Columns(workFlexIndex).Name, False)
                         ElseIf Me.miRowIndex <> -1 Then
                             tmpClock = GetRowSplitMinutes(Me.msubUse.Rows(Me.miRowIndex), workFlexIndex, i)
                         End If
@@ -240,7 +245,7 @@ Partial Public Class frmViewTimesheet
                 Continue For
             End If
 
-            hrs = day.WorkedMins / 60
+            hrs = day.TotalMinutes / 60
             If hrs = 0 Then
                 mlblPaid(i).Text = ""
             Else

@@ -4,7 +4,7 @@ Namespace WelroDex
 Partial Public Class frmViewTimesheet
   Inherits System.Windows.Forms.Form
 
-  Protected WithEvents _tbc2Weeks As System.Windows.Forms.TabControl
+  Protected WithEvents tbc2Weeks As System.Windows.Forms.TabControl
 
   Private Sub OnFormClosedSaveLayout(sender As Object, e As FormClosedEventArgs)
     ' The layout is saved only from step 3, the timesheet grid step, so positions from the earlier

@@ -97,7 +97,7 @@ Partial Public Class frmViewTimesheet
         summaryData = New clPrintData
 
         ''Process data
-        TimesheetHelpers.TimesheetPrinter.PrepareConsolidatedData(Me, printData, extraData, summaryData, GetSelectedStaffCodes(), msubUse, mtStartDate, _mtEndDate, _
+        TimesheetHelpers.TimesheetPrinter.PrintDetailShifts(Me, printData, extraData, summaryData, GetSelectedStaffCodes(), msubUse, mtStartDate, _mtEndDate, _
                                     mbViewingAtCentral, mStaff, msSiteName, msFullSiteName, RoleNames, _
                                     _hasChanges, _selectedDates, mpayUse, mbPreview, _reportFlags, _isLoadingData)
 
@@ -114,8 +114,8 @@ Partial Public Class frmViewTimesheet
 
         frmPrint = New DepartmentPrinting.PrintOptionsForm("", "", sPeriod, printData, customerMark, True, False, "", Nothing, extraData, False, CStr(True), False, False, False, summaryData, "", False)
         ' The option checkbox is cleared and hidden for the consolidated report.
-        frmPrint.chkOption.Checked = False
-        frmPrint.chkOption.Visible = False
+        frmPrint.chkOpt.Checked = False
+        frmPrint.chkOpt.Visible = False
 
         If Not _hasChanges Then
             AddHandler frmPrint.PrintRequested, AddressOf _comodMain.RosterPrintDepartments
@@ -143,7 +143,7 @@ Partial Public Class frmViewTimesheet
         _selectedDates.Sort()
 
         printData = New clPrintData
-        TimesheetHelpers.TimesheetPrinter.PrepareStaffData(Me, printData, GetSelectedStaffCodes(), msubUse, mtStartDate, _mtEndDate, _hasChanges, _
+        TimesheetHelpers.TimesheetPrinter.PrintDetailTimesheets(Me, printData, GetSelectedStaffCodes(), msubUse, mtStartDate, _mtEndDate, _hasChanges, _
                                  _selectedDates, mbViewingAtCentral, mStaff, msSiteName, msFullSiteName, mbPreview, _
                                  RoleNames, _reportFlags, _isLoadingData)
 
@@ -212,7 +212,7 @@ Partial Public Class frmViewTimesheet
             Next
         End If
 
-        TimesheetHelpers.TimesheetPrinter.PrepareSummaryData(Me, printData, headerData, summaryData, _reportFlags, msFullSiteName, mtStartDate, mbPreview, submitted, mStaff)
+        TimesheetHelpers.TimesheetPrinter.PrintTimesheetSummary(Me, printData, headerData, summaryData, _reportFlags, msFullSiteName, mtStartDate, mbPreview, submitted, mStaff)
 
         ' Compact styling is applied only when some section has more than 15 columns. Narrower
         ' reports keep their default layout.

@@ -29,7 +29,7 @@ Partial Public Class frmViewTimesheet
     Friend WithEvents btnPrev As System.Windows.Forms.Button
     Friend WithEvents pnlStep2 As System.Windows.Forms.Panel
     Friend WithEvents pnlStep3 As System.Windows.Forms.Panel
-    Friend WithEvents _tabBreakdown As System.Windows.Forms.TabPage
+    Friend WithEvents tabBreakdown As System.Windows.Forms.TabPage
     Friend WithEvents tbcHold As System.Windows.Forms.TabControl
     Friend WithEvents pnlStep0 As System.Windows.Forms.Panel
 
@@ -137,6 +137,22 @@ Partial Public Class frmViewTimesheet
 
     Friend Shared Function FindStaffIndex(ByVal staffEntries As Object, ByVal code As Object, ByVal IncludeTerminated As Boolean) As Integer
         Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
+    End Function
+
+    Friend Shared Function GetCurrentDateTime() As Date
+        Return Global.App.RosterHelpers.GetCurrentTime()
+    End Function
+
+    Friend Shared Function ConvertStaffListForPrinting(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Shared Function FindSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Function IsLoggedInAsSystemEngineer(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
 End Class
 End Namespace

@@ -7,7 +7,7 @@ Partial Public Class hrstatistics
     Inherits System.Windows.Forms.Form
 
     Sub LoadSiteList()
-        Dim eFlex As C1.Win.C1FlexGrid.C1FlexGrid, s As Site, MainServer, MainUser As String
+        Dim eFlex As C1.Win.C1FlexGrid.C1FlexGrid, s As clAccess.Site, MainServer, MainUser As String
         Dim InstallCode As String
         Dim row As Row
         eFlex = grdSites
@@ -25,10 +25,10 @@ Partial Public Class hrstatistics
         eFlex.Rows.Count = 1
         eFlex.AddItem("")
 
-        MainServer = _zenrazoFiles.AppCredentials.Server ' Access Server
-        MainUser = _zenrazoFiles.AppCredentials.Username ' Access Username
-        InstallCode = _zenrazoFiles.AppCredentials.InstallCode
-        Dim softwareName = _zenrazoFiles.GarviDex
+        MainServer = _comodFiles.AppCredentials.Server ' Access Server
+        MainUser = _comodFiles.AppCredentials.Username ' Access Username
+        InstallCode = _comodFiles.AppCredentials.InstallCode
+        Dim softwareName = _comodFiles.GarviDex
         ' When arguments are given, positions 0, 3 and 4 replace the stored server, user and
         ' install code.
         If My.Application.CommandLineArgs.Count > 0 Then
@@ -40,15 +40,15 @@ Partial Public Class hrstatistics
         ' Main site row
         row = eFlex.Rows(eFlex.Rows.Count - 1)
         row("chk") = "False"
-        row("Site") = _zenrazoFiles.Access.MainSiteName
+        row("Site") = _comodFiles.Access.MainSiteName
         ' DBase holds the server and username joined by "(", the same form used for each site row.
         row("DBase") = MainServer & "(" & MainUser
 
         ' Loop Through Sites in BridaTo Access and Add to Site list
         '-----------------------------------------------------------
-        For Each s In _zenrazoFiles.Access.Sites
+        For Each s In _comodFiles.Access.Sites
             ' Only sites reported as available are listed.
-            If _zenrazoFiles.Access.SiteIsAvailable(s.Username) Then
+            If _comodFiles.Access.SiteIsAvailable(s.Username) Then
                 eFlex.AddItem("")
                 Try
                     row = eFlex.Rows(eFlex.Rows.Count - 1)
@@ -74,10 +74,10 @@ Partial Public Class hrstatistics
         Me.Top = Me.Top - 10000
         ' The end date snaps to the last day of its month, so the range always ends on a whole
         ' month.
-        dtpEndDate.Value = _utils.GetEndOfMonth(dtpEndDate.Value)
+        dtpEndDate.Value = _utils.EOMDate(dtpEndDate.Value)
         ' Start is the day after the month-end twelve months back. If the end is the last day of
         ' May, the start becomes 1 June a year earlier, giving twelve whole months.
-        dtpStartDate.Value = _utils.GetEndOfMonth(DateAdd(DateInterval.Month, -12, dtpEndDate.Value)).AddDays(1)
+        dtpStartDate.Value = _utils.EOMDate(DateAdd(DateInterval.Month, -12, dtpEndDate.Value)).AddDays(1)
     End Sub
 
     Private Sub btnStartReport_Click(sender As Object, e As EventArgs)
@@ -139,10 +139,10 @@ Partial Public Class hrstatistics
     End Sub
 
 
-    Public Function SiteInfo(Sitename As String) As Site
+    Public Function SiteInfo(Sitename As String) As clAccess.Site
         Dim cnt, x As Integer
         cnt = -1
-        For Each s As Site In _zenrazoFiles.Access.Sites
+        For Each s As clAccess.Site In _comodFiles.Access.Sites
             cnt = cnt + 1
             If s.Name = Sitename Then
                 Exit For
@@ -152,7 +152,7 @@ Partial Public Class hrstatistics
         If cnt < 0 Then
             Return Nothing
         End If
-        Return _zenrazoFiles.Access.Sites(cnt)
+        Return _comodFiles.Access.Sites(cnt)
     End Function
     Public Sub SetRealDataValues()
 

@@ -53,7 +53,7 @@ Partial Public Class hrstatistics
                 ' Offered only once the save succeeds. A failure in saving or opening shows its
                 ' message instead.
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, mess186, MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
-                    Utils.OpenDefFile2(SaveFileDialog.FileName)
+                    Utils.OpenDefFile(SaveFileDialog.FileName)
                 End If
             Catch ex As Exception
                 MessageBox.Show(Me, ex.Message)
@@ -150,7 +150,7 @@ Partial Public Class hrstatistics
             If Tb.Name IsNot Nothing AndAlso Tb.Name <> WorkHourGraphCaption AndAlso Tb.Text <> WorkHourGraphCaption Then
                 Control = Tb.Controls(0)
                 If TypeOf Control Is frmgraph Then
-                    GraphControl = DirectCast(Control, frmgraph).pnlGraph.Controls(0)
+                    GraphControl = DirectCast(Control, frmgraph).Panel1.Controls(0)
 
                     If TypeOf GraphControl Is C1Chart Then
                         Dim chart As C1Chart = DirectCast(GraphControl, C1Chart)

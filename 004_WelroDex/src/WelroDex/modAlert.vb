@@ -453,24 +453,24 @@ Partial Public Module modAlert
         If _comodFiles.Access.LoadAllSites Then
             If StaffCode <> "" Then
 
-                iMaxIndex = App.RosterHelpers.StaffAvailItems.Count - 1
+                iMaxIndex = App.RosterHelpers.RosterEntries.Count - 1
                 For iItemIndex = 0 To iMaxIndex
 
                     'match the staff member in this store by their payroll code
                     If Not _comodFiles.GarviDex.CentralisedPayrollBureau OrElse Not _comodFiles.GarviDex.AllowAssigningStaffToMultipleStores Then
                         If PayCode <> "" Then
-                            iRowIndex_StaffList = App.RosterHelpers.StaffAvailItems(iItemIndex).locStaff.IndexOfExternalPayrollCode("", PayCode, False)
+                            iRowIndex_StaffList = App.RosterHelpers.RosterEntries(iItemIndex).Staff.IndexOfExternalPayrollCode("", PayCode, False)
                             If iRowIndex_StaffList <> -1 Then
-                                StaffCode = App.RosterHelpers.StaffAvailItems(iItemIndex).locStaff(iRowIndex_StaffList).Code
+                                StaffCode = App.RosterHelpers.RosterEntries(iItemIndex).Staff(iRowIndex_StaffList).Code
                             End If
                         End If
                     End If
 
                     dDate = CDate(Format(CheckDate, StringTable.GetMessageText(22826)))
 
-                    iMaxStaffIndexInStore = App.RosterHelpers.StaffAvailItems(iItemIndex).locAvail.Count - 1
+                    iMaxStaffIndexInStore = App.RosterHelpers.RosterEntries(iItemIndex).Availability.Count - 1
                     For iRowIndex = 0 To iMaxStaffIndexInStore
-                        oStaffAvail = App.RosterHelpers.StaffAvailItems(iItemIndex).locAvail(iRowIndex)
+                        oStaffAvail = App.RosterHelpers.RosterEntries(iItemIndex).Availability(iRowIndex)
                         If oStaffAvail.StaffCode = StaffCode Then
                             ' Start and end dates are inclusive.
                             If dDate >= CDate(Format(oStaffAvail.StartDate, StringTable.GetMessageText(22826))) And dDate <= CDate(Format(oStaffAvail.EndDate, StringTable.GetMessageText(22826))) Then

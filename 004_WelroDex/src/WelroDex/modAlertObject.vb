@@ -603,24 +603,24 @@ jmp:		Return StaffFullName
 			If _comodFiles.Access.LoadAllSites = True Then
 				If StaffCode <> "" Then
 
-					For SiteIndex As Integer = 0 To App.RosterHelpers.Sites.Count - 1
+					For SiteIndex As Integer = 0 To App.RosterHelpers.RosterEntries.Count - 1
 
 						' Unless both the centralised bureau and multi-store assignment are on,
 						' the staff member is looked up at each site by external payroll code.
 						If _comodFiles.GarviDex.CentralisedPayrollBureau = False OrElse _comodFiles.GarviDex.AllowAssigningStaffToMultipleStores = False Then
 							If ExternalPayrollCode <> "" Then
-								StaffIndex = App.RosterHelpers.Sites(SiteIndex).Staff.IndexOfExternalPayrollCode("", ExternalPayrollCode, False)
+								StaffIndex = App.RosterHelpers.RosterEntries(SiteIndex).Staff.IndexOfExternalPayrollCode("", ExternalPayrollCode, False)
 
 								If StaffIndex <> -1 Then
-									StaffCode = App.RosterHelpers.Sites(SiteIndex).Staff(StaffIndex).Code
+									StaffCode = App.RosterHelpers.RosterEntries(SiteIndex).Staff(StaffIndex).Code
 								End If
 							End If
 						End If
 
 						CheckDate = CDate(Format(StartDate, "dd/MM/yyyy"))
 
-						For AvailIndex As Integer = 0 To App.RosterHelpers.Sites(SiteIndex).Avail.Count - 1
-							AvailEntry = App.RosterHelpers.Sites(SiteIndex).Avail(AvailIndex)
+						For AvailIndex As Integer = 0 To App.RosterHelpers.RosterEntries(SiteIndex).Availability.Count - 1
+							AvailEntry = App.RosterHelpers.RosterEntries(SiteIndex).Availability(AvailIndex)
 
 							If AvailEntry.StaffCode = StaffCode Then
 								If CheckDate >= CDate(Format(AvailEntry.StartDate, "dd/MM/yyyy")) And CheckDate <= CDate(Format(AvailEntry.EndDate, "dd/MM/yyyy")) Then

@@ -211,7 +211,7 @@ Namespace WelroDex
                             ' dropped if it has splits and none match. A row with no splits keeps
                             ' the initial True.
                             If DepartmentBreakColumns AndAlso IncludeDepartments IsNot Nothing AndAlso IncludeDepartments.Count > 0 Then
-                                For Each split In theHoursRoster.Rows(i).Days(theDay).RosterSplits
+                                For Each split As clHoursRoster.clSplit In theHoursRoster.Rows(i).Days(theDay).RosterSplits
                                     If IncludeDepartments.Contains(split.Department) Then
                                         DatesToPrint_This_Day_For_Loop_For_i = True
                                         Exit For

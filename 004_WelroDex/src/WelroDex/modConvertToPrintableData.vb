@@ -9,6 +9,19 @@ Imports System.Web
 Namespace WelroDex
 Partial Public Module modConvertToPrintableData
 
+    ' Headings of the printed timesheet sections.
+    Private Const RES_Timesheet As String = "Timesheet"
+    Private Const RES_X_Timesheet As String = " - "
+    Private Const RES_DateTotalStaffNote As String = "Date"
+    Private Const RES_Notes As String = "Notes"
+    Private Const RES_Employee As String = "Employee"
+    Private Const RES_Surname As String = "Surname"
+    Private Const RES_FirstName As String = "First Name"
+    ''' <summary>Put before the code of a staff member not in the staff list.</summary>
+    Private Const RES_Code As String = "Code "
+    ''' <summary>Dates in the heading of a printed roster week.</summary>
+    Private Const LongDateFormat As String = "dddd d MMMM yyyy"
+
     ''' <summary>
     ''' Builds the printable timesheet from a copy of the submitted data. The body is split by pay
     ''' group, department, both or neither. Notes, rate changes and terminations sections are put in
@@ -374,6 +387,14 @@ Partial Public Module modConvertToPrintableData
 
     Friend Function FindGroupIndex(ByVal a As Object, ByVal b As Object) As Integer
         Return Global.RosterPrinting2.RosterPrintHelper.FindGroupIndex(a, b)
+    End Function
+
+    Friend Function ConcatTwo(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Function ColumnCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
     End Function
 End Module
 End Namespace

@@ -638,6 +638,7 @@ Public Module modEnums
         SUBMIT_TO_DB
         SUBMIT_LOCAL
         CONFIRM_BUT_DONT_SUBMIT
+        CONFIRM_THEN_SUBMIT
     End Enum
 
     <Serializable()> _

@@ -4,6 +4,37 @@ Imports RemoteRequests
 
 Namespace WelroDex
 Public Module modRosterPublishing
+    ''' <summary>The portal table that holds a site's publishing options (CustomerSitesList, as cls_v2_WlCustomerSitesList).</summary>
+    Private Const SportalSiteExcludedSiteCode As String = "CustomerSitesList"
+    ''' <summary>HasObject of a notification that carries no object.</summary>
+    Private Const WINFALSE As String = "N"
+    ' The language-table texts of the publish notification are not in the first commit (the
+    ' hidden-string layer): they stay empty.
+    Private ReadOnly LANG0050 As String = String.Empty
+    Private ReadOnly LANG0061 As String = String.Empty
+    Private ReadOnly LANG0062 As String = String.Empty
+    Private ReadOnly LANG0068 As String = String.Empty
+    Private ReadOnly LANG0069 As String = String.Empty
+    Private ReadOnly LANG0070 As String = String.Empty
+    Private ReadOnly LANG0082 As String = String.Empty
+    Private ReadOnly LANG0083 As String = String.Empty
+
+    ''' <summary>This machine and the user signed in, for error reports.</summary>
+    Private ReadOnly Property MachineAndUser As String
+        Get
+            Return My.Computer.Name & "\" & Cloud.Session.modSession.Username
+        End Get
+    End Property
+
+    ''' <summary>The sender of error reports, as the other reports of the program use it.</summary>
+    Private NotInheritable Class Emails
+        Public Shared ReadOnly Property SupportEmailAddress As String
+            Get
+                Return StringTable.StringTable.GetMessageText(6004)
+            End Get
+        End Property
+    End Class
+
     Dim CalledBy As String = ""
     Dim ToLog As String = ""
     Private UsingPublishedRosterSnapshot As Boolean = False
@@ -491,7 +522,7 @@ Public Module modRosterPublishing
                             Dim NewListItem As New WelroDex.PushNotifications.clSendToGroups
                             .SendTo.Add(NewListItem)
                             NewListItem.SiteCode = SiteCode
-                            NewListItem.SendToGroupType = WelroDex.PushNotifications.clSendToGroups.SendToGroupTypes.Sitecode
+                            NewListItem.SendToGroupType = WelroDex.PushNotifications.clPushNotifications.ePushWhat.Site
                             NewListItem.SendToGroupString = SiteCode
                             SendPushNotificationRosterPublished = PushNotificationItem.Update(RequestHelper.GetCurrentValue())
                         Case RosterPushWhat.Dept
@@ -502,7 +533,7 @@ Public Module modRosterPublishing
                                     Dim NewListItem As New WelroDex.PushNotifications.clSendToGroups
                                     .SendTo.Add(NewListItem)
                                     NewListItem.SiteCode = SiteCode
-                                    NewListItem.SendToGroupType = WelroDex.PushNotifications.clSendToGroups.SendToGroupTypes.Department
+                                    NewListItem.SendToGroupType = WelroDex.PushNotifications.clPushNotifications.ePushWhat.Dept
                                     NewListItem.SendToGroupString = ListOfStaffCodesorDepts(i)
                                 Next
                                 SendPushNotificationRosterPublished = PushNotificationItem.Update(RequestHelper.GetCurrentValue())
@@ -515,7 +546,7 @@ Public Module modRosterPublishing
                                     Dim NewListItem As New WelroDex.PushNotifications.clSendToGroups
                                     .SendTo.Add(NewListItem)
                                     NewListItem.SiteCode = SiteCode
-                                    NewListItem.SendToGroupType = WelroDex.PushNotifications.clSendToGroups.SendToGroupTypes.Staff
+                                    NewListItem.SendToGroupType = WelroDex.PushNotifications.clPushNotifications.ePushWhat.Staff
                                     NewListItem.SendToGroupString = ListOfStaffCodesorDepts(i)
                                 Next
                                 SendPushNotificationRosterPublished = PushNotificationItem.Update(RequestHelper.GetCurrentValue())

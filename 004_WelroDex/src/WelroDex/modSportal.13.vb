@@ -48,7 +48,7 @@ Partial Public Module modSportal
         ' past years that are not re-sent below, are gone from the server.
         SQLstmt = "delete from HoursAndPay"
         SQLstmt = SQLstmt & " where HPType = 'H'"
-        SQLstmt = SQLstmt & " and SiteCode = " & util.QuoteString(SiteCode)
+        SQLstmt = SQLstmt & " and SiteCode = " & util.Squote(SiteCode)
 
         '-- This one is not essential, but it gets the SQL query file sent to the site
         Try

@@ -7,6 +7,13 @@ Imports WelroDex.clsSportalAPI
 Namespace WelroDex
 Partial Public Module modSportal
 
+    ' The markers the portal roster e-mail shows in place of a time, as the printed roster shows
+    ' them (clHoursRoster), written for HTML.
+    Private Const DO_OPEN As String = "^"
+    Private Const DO_FIRSTP As String = "FP&gt;"
+    Private Const DO_CLOSE As String = "&lt;UC&gt;"
+    Private Const DO_REQUIRED As String = "REQ"
+
     Private Function GetEmailText(ByVal RosterCode As String, ByVal ClinicName As String, ByVal WeekStart As Date, ByVal clProws As List(Of clRoster.clRow), ByVal UseDepartments As Boolean) As String
         '*** Generic HTML formatted
 

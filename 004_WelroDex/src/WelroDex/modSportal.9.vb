@@ -59,7 +59,7 @@ Partial Public Module modSportal
         Dim Susername As String
 
         Dim SportalAPI As New clsSportalAPI(WhichSportalServer, True, 600000)
-        Dim PubHols() As PubHolType = _comodFiles.PubHols
+        Dim PubHols() As clPubHols.Entry = _comodFiles.PubHols.ToArray()
 
         sql = ""
 
@@ -107,12 +107,12 @@ Partial Public Module modSportal
 
 
         Dim SportalAPI As New clsSportalAPI(WhichSportalServer, True, 600000)
-        Dim PubHols() As PubHolType = _comodFiles.PubHols
+        Dim PubHols() As clPubHols.Entry = _comodFiles.PubHols.ToArray()
 
         Dim sql As String = ""
 
         sql = "update RecentlyUsedReports set  " & vbCrLf
-        sql = sql & vbCrLf & "SiteSettings = " & util.Squote(util.EscapeSqlText(SiteSettingsStr))
+        sql = sql & vbCrLf & "SiteSettings = " & util.Squote(util.EscapeSql(SiteSettingsStr))
         sql = sql & vbCrLf & "where SiteCode = " & util.Squote(If(ForSiteCode = "Pop3EmailList", modSession.Username, ForSiteCode))
         Dim res = SportalAPI.RunAPIQuery(sql, clsSportalAPI_Base.eApiCallType.SqlCommand, clsSportalAPI_Base.eReturnAs.VbDatatable, 2)
         If TypeOf (res) Is DataTable Then

@@ -547,5 +547,21 @@ Partial Public Module modSportal
     Friend Function IsStaffTerminated(ByVal entry As Object) As Boolean
         Return Global.WelroDex.frmSMSSend.IsStaffTerminated(entry)
     End Function
+
+    Friend Function EscapeSqlText(ByVal utils As Object, ByVal value As Object) As Object
+        Return DirectCast(utils, Global.WelroDex.Utils).EscapeSql(CStr(value))
+    End Function
+
+    Friend Function QuoteString(ByVal utils As Object, ByVal value As Object) As Object
+        Return DirectCast(utils, Global.WelroDex.Utils).Squote(CStr(value))
+    End Function
+
+    Friend Function ConvertStaffListForPrinting(ByVal staffList As Object) As Object
+        Return Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(DirectCast(staffList, ObsaTo.Core.StaffList))
+    End Function
+
+    Friend Function ConcatenateStrings(ByVal values As Object) As Object
+        Return Global.WelroDex.frmSMSSend.ConcatStringArray(values)
+    End Function
 End Module
 End Namespace

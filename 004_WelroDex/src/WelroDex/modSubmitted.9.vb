@@ -119,6 +119,13 @@ Public NotInheritable Class Totp
     Private Shared ReadOnly UnixEpoch As New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)
 
     ''' <summary>
+    ''' The secret is the base-32 text the authenticator app was given.
+    ''' </summary>
+    Public Sub New(ByVal Secret As String)
+        secretKey = Base32Decode(Secret)
+    End Sub
+
+    ''' <summary>
     ''' Validates the passed code against the secret provided when creating the Totp object.
     '''
     ''' There is a 60 second clock window where the current, previous, and next OTP

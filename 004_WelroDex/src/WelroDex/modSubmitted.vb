@@ -289,8 +289,8 @@ Partial Public Module modSubmitted
         Dim tmp As New clPeriod(period)
         ' 1440 is 24 × 60. Example: an end of 1560 minutes becomes 1440, so the copy ends at
         ' midnight.
-        If period.EndTime.TimeAsMinutes > 1440 Then
-            tmp.EndTime.TimeAsMinutes = 1440
+        If period.EndTime.MinutesSinceMidnight > 1440 Then
+            tmp.EndTime.MinutesSinceMidnight = 1440
         End If
         Return tmp
     End Function

@@ -57,9 +57,9 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                 Count = _comodFiles.SiteSettings.Allowances.IndexOf(DisplayName)
                 If Count = -1 Then
                     If OverwriteExisting Then
-                        Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelMYOBJob(ImportJobID)
+                        Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelJob(ImportJobID)
                     Else
-                        Count = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(ImportJobID)
+                        Count = _comodFiles.SiteSettings.Allowances.IndexOfJob(ImportJobID)
                     End If
                 End If
                 If Count = -1 Then uctGridImport.usrRows.Add(PayCats(i).Name, True, DisplayName, ImportJobID)
@@ -131,9 +131,9 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                                 Count = _comodFiles.SiteSettings.Allowances.IndexOf(DisplayName)
                                 If Count = -1 Then
                                     If OverwriteExisting Then
-                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelMYOBJob(ImportJobID)
+                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelJob(ImportJobID)
                                     Else
-                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(ImportJobID)
+                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfJob(ImportJobID)
                                     End If
                                 End If
                                 If Count = -1 Then uctGridImport.usrRows.Add(ProjectList(i).ProjectID.value, True, DisplayName, ImportJobID)
@@ -171,9 +171,9 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                                 Count = _comodFiles.SiteSettings.Allowances.IndexOf(DisplayName)
                                 If Count = -1 Then
                                     If OverwriteExisting Then
-                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelMYOBJob(ImportJobID)
+                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelJob(ImportJobID)
                                     Else
-                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(ImportJobID)
+                                        Count = _comodFiles.SiteSettings.Allowances.IndexOfJob(ImportJobID)
                                     End If
                                 End If
                                 If Count = -1 Then uctGridImport.usrRows.Add(TaskList(i).id, True, DisplayName, ImportJobID)
@@ -215,9 +215,9 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                             Count = _comodFiles.SiteSettings.Allowances.IndexOf(DisplayName)
                             If Count = -1 Then
                                 If OverwriteExisting Then
-                                    Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelMYOBJob(ImportJobID)
+                                    Count = _comodFiles.SiteSettings.Allowances.IndexOfParallelJob(ImportJobID)
                                 Else
-                                    Count = _comodFiles.SiteSettings.Allowances.IndexOfMYOBJob(ImportJobID)
+                                    Count = _comodFiles.SiteSettings.Allowances.IndexOfJob(ImportJobID)
                                 End If
                             End If
                             If Count = -1 Then uctGridImport.usrRows.Add(SubAccountList(i).SubaccountID.value, True, DisplayName, ImportJobID)

@@ -50,7 +50,7 @@ Partial Public Class ucChkcombo
       ' Despite its name, this is the list height: one row per item up to
       ' _InitialDropDownItemsCount, plus one spare row. For example, 12 items, a limit of 8 and a
       ' 15px font give 9*15 = 135, then 141.75 after the 5% margin, which rounds to 142.
-      newwidth = (Math.Min(Me.CheckList.Items.Count, _InitialDropDownItemsCount) + 1) * Me.CheckList.Font.Height
+      newwidth = (Math.Min(Me.cb.Items.Count, _InitialDropDownItemsCount) + 1) * Me.cb.Font.Height
       newwidth = CInt(newwidth * 1.05)
       NewHeight += newwidth
 
@@ -99,7 +99,7 @@ Partial Public Class ucChkcombo
     Me.BringToFront()
     Try
       ' Focusing the list can fail; the error is ignored so the expand still completes.
-      Me.CheckList.Select()
+      Me.cb.Select()
     Catch ex As Exception
     End Try
     _hasPendingChange = False
@@ -115,8 +115,8 @@ Partial Public Class ucChkcombo
     _checkedItems.Clear()
     Dim index As Integer
 
-    For index = 0 To Me.CheckList.Items.Count - 1
-      Dim i As Object = Me.CheckList.Items(index)
+    For index = 0 To Me.cb.Items.Count - 1
+      Dim i As Object = Me.cb.Items(index)
       If CheckList.CheckedItems.Contains(i) Then SetSelItems(i, index, True)
     Next
     setTextDisplay()

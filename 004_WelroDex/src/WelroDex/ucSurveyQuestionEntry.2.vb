@@ -73,7 +73,7 @@ Partial Public Class ucSurveyQuestionEntry
         Dim SubQuestionForOption As String = lvOptions.SelectedItems.Item(0).Text
         ' The button caption picks the action: if the uppercased caption starts with resource
         ' 613586, the sub-question is added, otherwise removed.
-        If btnAddSubquestionForOption.Text.ToUpper().StartsWith(CStr(LookupResource(613586))) Then
+        If btnSubQuestionForOption.Text.ToUpper().StartsWith(CStr(LookupResource(613586))) Then
             RaiseEvent AddSubQuestion(Me, ThisQuestion, SubQuestionForOption)
         Else
             RaiseEvent RemoveSubQuestion(Me, ThisQuestion, SubQuestionForOption)

@@ -21,7 +21,7 @@ Partial Public Class ucSurveyQuestionEntry
     Friend WithEvents pnlQ As System.Windows.Forms.Panel
     Friend WithEvents btnRemoveOption As System.Windows.Forms.Button
     Friend WithEvents lvOptions As System.Windows.Forms.ListView
-    Friend WithEvents btnAddSubquestionForOption As System.Windows.Forms.Button
+    Friend WithEvents btnSubQuestionForOption As System.Windows.Forms.Button
     Friend WithEvents btnAddOption As System.Windows.Forms.Button
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents txtOption As System.Windows.Forms.TextBox

@@ -33,7 +33,7 @@ Partial Public Class ucSurveyQuestionEntry
         .Font = nlLblQno.Font
       End With
 
-      AppSettings.ControlHelpers.ReplaceControl(btnAddSubquestionForOption, nlbtnSubQuestionForOption)
+      AppSettings.ControlHelpers.ReplaceControl(btnSubQuestionForOption, nlbtnSubQuestionForOption)
       AppSettings.ControlHelpers.ReplaceControl(btnRemoveOption, nlbtnRemoveOption)
       AppSettings.ControlHelpers.ReplaceControl(btnDeleteThisQuestion, nlbtnDeletethisquestion)
 
@@ -72,11 +72,11 @@ Partial Public Class ucSurveyQuestionEntry
   ''' </summary>
   Sub SetAddRemoveText(ByVal txt As String)
     If txt = "ADD SUBQUESTION" Then
-      btnAddSubquestionForOption.Text = btnAddSubquestionForOption.Text.Replace("REMOVE SUBQUESTION", "ADD SUBQUESTION")
+      btnSubQuestionForOption.Text = btnSubQuestionForOption.Text.Replace("REMOVE SUBQUESTION", "ADD SUBQUESTION")
       Exit Sub
     End If
 
-    btnAddSubquestionForOption.Text = Replace(btnAddSubquestionForOption.Text, "ADD SUBQUESTION", "REMOVE SUBQUESTION")
+    btnSubQuestionForOption.Text = Replace(btnSubQuestionForOption.Text, "ADD SUBQUESTION", "REMOVE SUBQUESTION")
 
   End Sub
 

@@ -102,5 +102,21 @@ Partial Public Class uctBudget
     Friend Shared Function GetWeeklyTotalHeadingLabel(ByVal target As Object) As Object
         Return DirectCast(target, uctBudget).lblWeeklyTotalHeading
     End Function
+
+    Friend Shared Function GetAltRowBackColor() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.ALT_ROW
+    End Function
+
+    Friend Shared Function GetBrandBackground() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+    End Function
+
+    Friend Shared Function GetBrandForeground() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+    End Function
+
+    Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
 End Class
 End Namespace

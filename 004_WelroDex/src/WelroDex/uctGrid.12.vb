@@ -121,6 +121,11 @@ Partial Public Class uctGrid
         Private _columnIndex As Integer
         Private _owner As uctGrid
 
+        Public Sub New(ByVal ColumnIndex As Integer, ByVal Owner As uctGrid)
+            _columnIndex = ColumnIndex
+            _owner = Owner
+        End Sub
+
         ''' <summary>
         ''' Calling this with no arguments clears the column's choices.
         ''' </summary>

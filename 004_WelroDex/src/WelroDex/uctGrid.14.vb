@@ -169,6 +169,11 @@ Partial Public Class uctGrid
     Private Class CellContext
         Public Row As DataGridViewRow
         Public Text As String
+
+        Public Sub New(ByVal Row As DataGridViewRow, ByVal Text As String)
+            Me.Row = Row
+            Me.Text = Text
+        End Sub
     End Class
 #End Region
 

@@ -30,7 +30,7 @@ Partial Public Class uctGrid
     End Property
 
     Private Sub uctGrid_Load(ByVal sender As Object, ByVal e As System.EventArgs)
-        With Grid
+        With mGrid
             .Parent = Me
             .AllowDrop = True
             .AllowUserToAddRows = False
@@ -89,8 +89,8 @@ Partial Public Class uctGrid
         ' An out-of-range column index returns without sorting or raising an error.
         ' ThenByColumnIndex is passed on unchecked.
         If ColumnIndex < 0 Then Exit Sub
-        If ColumnIndex >= Me.Grid.ColumnCount Then Exit Sub
-        Me.Grid.Sort(New SortRequest(ColumnIndex, SortOrder, mGrid.mColInfo, ThenByColumnIndex))
+        If ColumnIndex >= Me.mGrid.ColumnCount Then Exit Sub
+        Me.mGrid.Sort(New SortRequest(ColumnIndex, SortOrder, mGrid.mColInfo, ThenByColumnIndex))
     End Sub
 
     Public Sub usrRefreshScrollbars()
@@ -99,7 +99,7 @@ Partial Public Class uctGrid
         Dim sb As ScrollBars
 
         FDR = mGrid.FirstDisplayedScrollingRowIndex
-        FDC = Grid.FirstDisplayedScrollingColumnIndex
+        FDC = mGrid.FirstDisplayedScrollingColumnIndex
 
         ' Switching the scroll bars to None and back forces the grid to rebuild them. That resets
         ' the scroll position, which is why the first visible row and column are saved above and
@@ -111,11 +111,11 @@ Partial Public Class uctGrid
         ' The index is -1 when no row is displayed, for example in an empty grid, so restoring is
         ' skipped then.
         If FDR > -1 Then
-            Grid.FirstDisplayedScrollingRowIndex = FDR
+            mGrid.FirstDisplayedScrollingRowIndex = FDR
         End If
 
         If FDC > -1 Then
-            Grid.FirstDisplayedScrollingColumnIndex = FDC
+            mGrid.FirstDisplayedScrollingColumnIndex = FDC
         End If
     End Sub
 

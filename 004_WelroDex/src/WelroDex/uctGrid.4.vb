@@ -117,6 +117,24 @@ Partial Public Class uctGrid
             Return New rowInfo(Me, RowIndex)
         End Get
     End Property
+
+    ''' <summary>The grid's own rows, for reading the cells (Utils.PrintWLGridCtl).</summary>
+    <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+    Public ReadOnly Property rows As DataGridViewRowCollection
+        Get
+            Return mGrid.Rows
+        End Get
+    End Property
+
+    Public Function getGridColType(ByVal ColIndex As Integer) As enumType
+        Return mGrid.mColInfo(ColIndex).Type
+    End Function
+
+    ''' <summary>
+    ''' The width every column is given when the fill mode changes (its fill weight in fill mode);
+    ''' 100, the grid's own default column width, until set.
+    ''' </summary>
+    Public Property usrColWidth As Integer = 100
 #End Region
 
 #Region "Grid events"

@@ -51,7 +51,7 @@ Partial Public Class uctGrid
         ' Checkbox changes were already reported and committed in CurrentCellDirtyStateChanged.
         If Me.mGrid.mColInfo(Me.mGrid.CurrentCell.ColumnIndex).Type = enumType.CHECKBOX Then Return
         If Me.mGrid.mColInfo(Me.mGrid.CurrentCell.ColumnIndex).Type = enumType.EDITABLE_COMBO Then
-            Me.mGrid.AddEditingItemToComboList(False)
+            Me.mGrid.AddEditingItemToComboListIfRequired(False)
         End If
 
         oldvalueAsString = CStr(mGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).EditedFormattedValue)

@@ -113,6 +113,15 @@ Partial Public Class uctGrid
             Return o
         End Function
 
+        ''' <summary>The style of the cell; Nothing for a row out of range.</summary>
+        Public ReadOnly Property Style As DataGridViewCellStyle
+            Get
+                Dim c As DataGridViewCell = GetCell()
+                If c Is Nothing Then Return Nothing
+                Return c.Style
+            End Get
+        End Property
+
         Property ComboIndex() As Integer
             Get
                 Dim iCellOffset As Integer

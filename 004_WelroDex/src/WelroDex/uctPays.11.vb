@@ -10,7 +10,7 @@ Partial Friend Class uctPays
 
         ' Whole-roster mode needs the current day's filtered rows, so the scrollbar is left as it
         ' is while the selected tab has an empty name, unless a capture is running.
-        If Not mbRosterByEmployee AndAlso Not AppSettings.ControlHelpers.CaptureInProgress AndAlso Me.tcPays.SelectedTab.Name = "" Then Exit Sub
+        If Not mbRosterByEmployee AndAlso Not AppSettings.ControlHelpers.CaptureInProgress AndAlso Me.tbcPays.SelectedTab.Name = "" Then Exit Sub
 
         ' Suppresses the scroll handler while Value is set from code here.
         mbIgnoreScroll = True
@@ -75,7 +75,7 @@ Partial Friend Class uctPays
 
         If Me.mbRosterByEmployee Then
             ' By employee on the hours tab, the labels stay unchanged unless a capture is running.
-            If Not AppSettings.ControlHelpers.CaptureInProgress AndAlso Me.tcPays.SelectedTab Is Me.tpHours Then Exit Sub
+            If Not AppSettings.ControlHelpers.CaptureInProgress AndAlso Me.tbcPays.SelectedTab Is Me.tabHours Then Exit Sub
 
             iStaffIndex = Me.GetStaffIndexForRosterByEmployee
             If iStaffIndex = -1 Then Exit Sub

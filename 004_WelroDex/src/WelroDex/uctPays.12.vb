@@ -126,7 +126,7 @@ Partial Class uctPays
             radTimes.Visible = False
             chkIncludeWorkedHoursOnly.Visible = False
 
-            If _comodFiles.Access.CheckPerm(enumUserPerm.SEE_FINANCIALS) Then
+            If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
                 chkCostPerShift.Visible = True
             Else
                 chkCostPerShift.Visible = False

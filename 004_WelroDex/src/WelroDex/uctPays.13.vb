@@ -244,7 +244,7 @@ Partial Friend Class uctPays
   Private Sub chkCostPerShift_CheckedChanged(sender As Object, e As EventArgs) Handles chkCostPerShift.CheckedChanged
 
     ' Without financial permission the toggle changes nothing and is not saved.
-    If Not Access.TstPerm(enumUserPerm.SEE_FINANCIALS) Then
+    If Not Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
       Exit Sub
     End If
 

@@ -218,7 +218,7 @@ Partial Friend Class uctPays
         ' passes False to every row.
         IsPubHol = False
         If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
-            IsPubHol = IsPublicHoliday(App.RosterHelpers.RosterDate, _comodFiles.PubHols, _comodFiles.LocHols, True)
+            IsPubHol = _comodMain.IsPubHol(App.RosterHelpers.RosterDate, _comodFiles.PubHols, _comodFiles.LocHols, True)
         End If
 
         For CurrentRow = 0 To SHIFT_SELECTOR_COUNT - 1

@@ -151,7 +151,7 @@ Partial Class uctPays
             lstrData = ""
 
             If Me.lvwSummary.Items(lintIndex).Tag IsNot Nothing Then
-                If _comodFiles.Access.CheckUserPermission(enumUserPerm.SEE_FINANCIALS) Then
+                If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
                     ' The same Tag entry, at column count minus two, is both the flag tested here
                     ' and the amount printed below. A value that converts to False, such as zero,
                     ' leaves the cell blank.
@@ -196,7 +196,7 @@ Partial Class uctPays
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
             Try
-                lintIndex = CInt(Me.pnlStaffButtons.Items(Me.pnlStaffButtons.SelectedIndex))
+                lintIndex = CInt(Me.NewLookDayStrip().Items(Me.NewLookDayStrip().ReadSelectedIndex()))
             Catch tmpEx As Exception
                 lintIndex = -1
             End Try

@@ -59,7 +59,7 @@ Partial Friend Class uctPays
                 If I < SHIFT_SELECTOR_COUNT Then
 
                     If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
-                        IsPublicHoliday(App.RosterHelpers.RosterDate.AddDays(I), PubHols, LocHols, True)
+                        IsPubHol(App.RosterHelpers.RosterDate.AddDays(I), PubHols, LocHols, True)
                     End If
 
                     ' Role names and colours are taken for day I, because each strip here shows a
@@ -75,7 +75,7 @@ Partial Friend Class uctPays
         Else
 
             If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
-                IsPublicHoliday(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True)
+                IsPubHol(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True)
             End If
 
             CurrentDayIndex = GetCurrentDayIndex()

@@ -19,7 +19,7 @@ Partial Class uctPays
         Me.lblDailyHours = New System.Windows.Forms.Label()
         Me._lblDailyHoursHeading = New System.Windows.Forms.Label()
         Me._grpDay = New System.Windows.Forms.Panel()
-        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.tipMain = New System.Windows.Forms.ToolTip(Me.components)
         Me.tbcPays = New WelroDex.DraggableTabControl.DraggableTabControl()
         Me.tabHours = New System.Windows.Forms.TabPage()
         Me.lvwSummary = New System.Windows.Forms.ListView()

@@ -226,5 +226,45 @@ Partial Friend Class uctPays
     Friend Shared Function GetSplitCount(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of clPays.clSplit)).Count
     End Function
+
+    Friend Shared Sub SetStripClockTimeDisplay(ByVal target As Object, ByVal value As RosterStrip.enmClockTimeDisplay)
+        DirectCast(target, RosterStrip).ClockTimeDisplay = value
+    End Sub
+
+    Friend Shared Function GetAltRowColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.ALT_ROW
+    End Function
+
+    Friend Shared Function GetMoccasinColour() As Color
+        Return Color.Moccasin
+    End Function
+
+    Friend Shared Function GetRebrandBackColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+    End Function
+
+    Friend Shared Function ConvertClockTimesForPrinting(ByVal clockTimes As Object, ByVal fromDate As Date, ByVal toDate As Date) As Object
+        Return Global.WelroDex.ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(DirectCast(clockTimes, ObsaTo.Core.ClockTimes), fromDate, toDate)
+    End Function
+
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function GetControlsCollection(ByVal target As Object) As Object
+        Return DirectCast(target, Control).Controls
+    End Function
+
+    Friend Shared Function IntegerToText(ByVal value As Object) As Object
+        Return CStr(value)
+    End Function
+
+    Friend Shared Function GetSubmittedRowCount(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
+
+    Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
+        Return Global.WelroDex._comodMain.UseRebrandDarkMode()
+    End Function
 End Class
 End Namespace

@@ -61,7 +61,7 @@ Partial Friend Class uctPays
                 If mTSStaff Is Nothing Then
                     mTSStaff = App.RosterHelpers.CurrentStaff
                 End If
-                RosterPrinting2.RosterPrintHelper.PopulateWorkedHours(App.RosterHelpers.CurrentUsername, mTSStaff, Me.lvwSummary, GetDepartmentFilter(), App.RosterHelpers.RosterDate, Me.chkIncludeWorkedHoursOnly.Checked, _
+                RosterPrinting2.RosterPrintHelper.PrintRoster(App.RosterHelpers.CurrentUsername, mTSStaff, Me.lvwSummary, GetDepartmentFilter(), App.RosterHelpers.RosterDate, Me.chkIncludeWorkedHoursOnly.Checked, _
                                                                 mRoster, mSubmitted, Me.radHours.Checked)
                 RefreshHourLabel()
                 ReadLocOpts(Me.ParentForm, "uctPays", "POPULATE")
@@ -79,7 +79,7 @@ Partial Friend Class uctPays
                 If mTSStaff Is Nothing Then
                     mTSStaff = App.RosterHelpers.CurrentStaff
                 End If
-                RosterPrinting2.RosterPrintHelper.PopulateWorkedHours(App.RosterHelpers.CurrentUsername, mTSStaff, Me.lvwSummary, GetDepartmentFilter(), App.RosterHelpers.RosterDate, Me.chkIncludeWorkedHoursOnly.Checked, _
+                RosterPrinting2.RosterPrintHelper.PrintRoster(App.RosterHelpers.CurrentUsername, mTSStaff, Me.lvwSummary, GetDepartmentFilter(), App.RosterHelpers.RosterDate, Me.chkIncludeWorkedHoursOnly.Checked, _
                                                                 mRoster, mSubmitted, Me.radHours.Checked)
                 RefreshHourLabel()
                 ReadLocOpts(Me.ParentForm, "uctPays", "POPULATE")
@@ -95,7 +95,7 @@ Partial Friend Class uctPays
         Dim oTheme As clsSkin2.clTheme = Helpers2.SkinModule.CreateTheme()
         ' Tab pages keep the system text colour while the radio buttons follow the theme body
         ' colours.
-        For Each pg As TabPage In Me.tabPays.TabPages
+        For Each pg As TabPage In Me.tbcPays.TabPages
             pg.ForeColor = SystemColors.ControlText
         Next
         Me.radHours.BackColor = oTheme.FormBody.BackColor.Value

@@ -108,7 +108,7 @@ Partial Friend Class uctRosterAPIv2_0
                     If d < SHIFT_SELECTOR_COUNT Then
 
                         If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
-                            IsPublicHoliday(dte, PubHols, LocHols, True)
+                            IsPubHol(dte, PubHols, LocHols, True)
                         End If
 
                         ' The strip holds the same list instance as the timesheet day, not a copy.
@@ -146,15 +146,15 @@ Partial Friend Class uctRosterAPIv2_0
 
             'Restrict the copy and clear buttons on a finalised or submitted roster
             If RosterIsFinalised() OrElse mSubmitted.IsSubmitted Then
-                ' Copying is left to system engineers, and clearing to data operators.
+                ' Copying and clearing are left to system engineers.
                 btnCopyFrom.Enabled = Access.LoggedInAsSystemEngineer()
-                btnClearDay.Enabled = Access.LoggedInAsDataOperator
+                btnClearDay.Enabled = Access.LoggedInAsSystemEngineer()
             End If
 
             txtDailyNotes.Refresh()
 
             If RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
-                IsPublicHoliday(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True)
+                IsPubHol(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True)
             End If
 
             ' If the current day index is past the last roster day (6 weekly, 13 fortnightly),

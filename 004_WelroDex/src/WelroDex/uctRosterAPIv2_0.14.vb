@@ -98,7 +98,7 @@ Namespace WelroDex
                         End If
 
                         sValidity = CheckValidity(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), GetCurrentDayIndex(), prdSplit, CStr(objShift.Splits(iSplit).Dept), tSplit, cS.GetSpans(App.RosterHelpers.RosterDate), App.RosterHelpers.RosterDate, iSplit, iControlIndex, CType(cS.ShiftRef.Departments, ObsaTo.Core.APIUnorderedUniqueList(Of String)))
-                        cS.SetSplitValidity(iSplit, sValidity)
+                        cS.Invalid(iSplit) = sValidity
                     Next
                 End If
 
@@ -165,7 +165,7 @@ Namespace WelroDex
                     For iSplits = 0 To RS.SplitCount - 1
                         prdSplit = New clPeriod(App.RosterHelpers.RosterDate.AddDays(iDay), CDate(objShift.Splits(iSplits).Start), CDate(objShift.Splits(iSplits).Finish))
                         sValidity = CheckValidity(App.RosterHelpers.RosterDate.AddDays(iDay), iDay, prdSplit, CStr(objShift.Splits(iSplits).Dept), App.RosterHelpers.CurrentStaff(iPos), RS.GetSpans(App.RosterHelpers.RosterDate), App.RosterHelpers.RosterDate, iSplits, iControlIndex, CType(RS.ShiftRef.Departments, ObsaTo.Core.APIUnorderedUniqueList(Of String)))
-                        RS.SetSplitValidity(iSplits, sValidity)
+                        RS.Invalid(iSplits) = sValidity
                     Next
                 End If
 

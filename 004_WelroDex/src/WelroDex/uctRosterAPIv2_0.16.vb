@@ -74,7 +74,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         If s <> "" Then
 
-            Dim i As Integer = staffe.GoTo(s, True)
+            Dim i As Integer = staffe.IndexOf(s, True)
             Dim currentStaffEntry As clStaff.Entry = If(i = -1, Nothing, staffe(i))
 
             If i = -1 OrElse Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, currentStaffEntry, False, False) Then
@@ -88,7 +88,7 @@ Partial Friend Class uctRosterAPIv2_0
                     For iDay As Integer = 0 To maxColtoStopLookingAt
                         Dim datec As Date = App.RosterHelpers.RosterDate.AddDays(iDay)
 
-                        Dim shiftindex As Integer = mtshCost.Days(datec).GetShiftIndex(s)
+                        Dim shiftindex As Integer = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(mtshCost.Days(datec), s)
 
                         ' A day with no shift for this staff code gets an empty one, so every day
                         ' in the range has a row the rebuilt splits can attach to.
@@ -103,7 +103,7 @@ Partial Friend Class uctRosterAPIv2_0
                         ' stack copies of the same roster splits.
                         mtshCost.Days(datec).Shifts(shiftindex).Splits = New APIIDList(Of Timesheet.Split)
 
-                        Dim rosterShiftIndex As Integer = mRoster.Days(datec).GetShiftIndex(s)
+                        Dim rosterShiftIndex As Integer = Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(mRoster.Days(datec), s)
 
                         If rosterShiftIndex <> -1 Then
 
@@ -141,7 +141,7 @@ Partial Friend Class uctRosterAPIv2_0
                                         ' A role listed among the allowances is stored as the
                                         ' split's Job, and otherwise as its Role. The same rule is
                                         ' repeated for every split built below.
-                                        If _comodFiles.SiteSettings.Allowances.GoTo(.Role) <> -1 Then
+                                        If _comodFiles.SiteSettings.Allowances.IndexOf(.Role) <> -1 Then
                                             split1.Job = .Role
                                         Else
                                             split1.Role = .Role
@@ -159,7 +159,7 @@ Partial Friend Class uctRosterAPIv2_0
                                         split2.EndTime = ends
                                         split2.Department = .Department
 
-                                        If _comodFiles.SiteSettings.Allowances.GoTo(.Role) <> -1 Then
+                                        If _comodFiles.SiteSettings.Allowances.IndexOf(.Role) <> -1 Then
                                             split2.Job = .Role
                                         Else
                                             split2.Role = .Role
@@ -174,7 +174,7 @@ Partial Friend Class uctRosterAPIv2_0
                                         split0.EndTime = .EndTime
                                         split0.Department = .Department
 
-                                        If _comodFiles.SiteSettings.Allowances.GoTo(.Role) <> -1 Then
+                                        If _comodFiles.SiteSettings.Allowances.IndexOf(.Role) <> -1 Then
                                             split0.Job = .Role
                                         Else
                                             split0.Role = .Role
@@ -222,7 +222,7 @@ Partial Friend Class uctRosterAPIv2_0
                         For iDay As Integer = 0 To 13
                             Dim rstd As Date = App.RosterHelpers.RosterDate.AddDays(iDay)
 
-                            Dim iControlDay As Integer = mtshCost.Days(rstd).GetShiftIndex(s)
+                            Dim iControlDay As Integer = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(mtshCost.Days(rstd), s)
 
                             If iControlDay <> -1 Then
                                 ' The wage counts only the departments in msNewDepartmentFilter.
@@ -237,7 +237,7 @@ Partial Friend Class uctRosterAPIv2_0
                         For iDay As Integer = 0 To 13
                             Dim rstd As Date = App.RosterHelpers.RosterDate.AddDays(iDay)
 
-                            Dim iControlDay As Integer = mtshCost.Days(rstd).GetShiftIndex(s)
+                            Dim iControlDay As Integer = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(mtshCost.Days(rstd), s)
 
                             If iControlDay <> -1 Then
                                 ShiftWage(iDay) = TimesheetUtilsv2_0._Shift.modAPIShift.TotalWage(mtshCost.Days(rstd).Shifts(iControlDay), msNewDepartmentFilter, mtshCost.PayGroups.Columns, r1, True)

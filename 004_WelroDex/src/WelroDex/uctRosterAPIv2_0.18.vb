@@ -15,7 +15,7 @@ Imports Rostering.Calculations
 Namespace WelroDex
 Partial Friend Class uctRosterAPIv2_0
     Inherits UserControl
-    Implements iParent, RosterForms.RosterForm.ILeaveView, RosterDayPicker.DayPickerForm.IDayCopyTarget, ReportLibrary.DayRosterForm.IRosterCopier
+    Implements frmStaffSelect_API.iParent, RosterForms.RosterForm.ILeaveView, RosterDayPicker.DayPickerForm.IDayCopyTarget, ReportLibrary.DayRosterForm.IRosterCopier
 
     Private Sub RosterStrip_ManualEntry(ByVal Sender As Object)
 

@@ -265,7 +265,7 @@ Partial Friend Class uctRosterAPIv2_0
             'use the standard shift colours
             dfc = Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftFillColour)
             bf = Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftTextColour)
-            mroShift(Index).SetShiftShade(bf, dfc)
+            mroShift(Index).RefreshColours(bf, dfc)
             Exit Sub
         Else
             dept = _comodFiles.StaffAPI.Item(StaffCode).SiteInfo(Cloud.Session.modSession.Username).DefaultDepartment
@@ -291,7 +291,7 @@ Partial Friend Class uctRosterAPIv2_0
             btnShift.ForeColor = bf
         End If
 
-        mroShift(Index).SetShiftShade(bf, dfc)
+        mroShift(Index).RefreshColours(bf, dfc)
     End Sub
 
     Private Sub UpdateOvertimeIndicator(ByVal Index As Integer)

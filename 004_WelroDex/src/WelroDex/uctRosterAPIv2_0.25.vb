@@ -14,13 +14,13 @@ Partial Class uctRosterAPIv2_0
 
         Dim PGp As clGroups.clPayGroup
         ' Roles are resolved against the pay groups of the day being edited.
-        PGp = _comodFiles.Groups(RosterHelpers.RosterDate.AddDays(Me.CurrentDayIndex))
+        PGp = _comodFiles.Groups(RosterHelpers.RosterDate.AddDays(Me.GetCurrentDayIndex()))
 
         Dim dtCopyFrom As Date
         Dim dtCopyTo As Date
 
         ' Only the date part is kept.
-        dtCopyTo = CDate(RosterHelpers.RosterDate.AddDays(Me.CurrentDayIndex).ToShortDateString)
+        dtCopyTo = CDate(RosterHelpers.RosterDate.AddDays(Me.GetCurrentDayIndex()).ToShortDateString)
 
         Dim bolRemoveLeave As Boolean = False
         Dim ShowBox As Boolean = False
@@ -117,7 +117,7 @@ Partial Class uctRosterAPIv2_0
                         ' Around-the-clock rosters can have hours that run into the next or
                         ' previous day, so those hours are removed from the copy.
                         If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
-                            Dim PrevDayShift As Roster.Shift = GetPrevDayInfo(tDestinationShift.StaffCode, Me.CurrentDayIndex)
+                            Dim PrevDayShift As Roster.Shift = GetPrevDayInfo(tDestinationShift.StaffCode, Me.GetCurrentDayIndex())
                             RosterHelpers.SubtractListSplits(tDestinationShift.Splits, PrevDayShift.Splits)
                             Dim NextDayShift As Roster.Shift = GetNextDayInfo(tDestinationShift.StaffCode, GetCurrentDayIndex())
                             RosterHelpers.SubtractListSplits(tDestinationShift.Splits, NextDayShift.Splits)

@@ -52,7 +52,7 @@ Partial Class uctRosterAPIv2_0
 
             If mbRosterByEmployee Then
                 curStaff = GetStaffCodeForRosterByEmployee()
-                staffIndex = _comodMain.GetStaffIndex(App.RosterHelpers.CurrentStaff, curStaff, True)
+                staffIndex = App.RosterHelpers.CurrentStaff.IndexOf(curStaff, True)
                 selStaff = If(staffIndex = -1, Nothing, App.RosterHelpers.CurrentStaff(staffIndex))
 
                 If staffIndex = -1 OrElse Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, selStaff, False, False) Then
@@ -118,7 +118,7 @@ Partial Class uctRosterAPIv2_0
         If mbRosterByEmployee Then
 
             stCurStaffCode = GetStaffCodeForRosterByEmployee()
-            curStaffIndex = _comodMain.GetStaffIndex(App.RosterHelpers.CurrentStaff, stCurStaffCode, True)
+            curStaffIndex = App.RosterHelpers.CurrentStaff.IndexOf(stCurStaffCode, True)
 
             If curStaffIndex <> -1 Then
                 ' "Department" is used only when the filter selects some, but not all,
@@ -159,7 +159,7 @@ Partial Class uctRosterAPIv2_0
 
             bIsHoliday = False
             If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
-                bIsHoliday = _comodMain.IsPublicHoliday(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), _comodFiles.PubHols, _comodFiles.LocHols, True)
+                bIsHoliday = _comodMain.IsPubHol(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), _comodFiles.PubHols, _comodFiles.LocHols, True)
             End If
 
             showConfirmed = False

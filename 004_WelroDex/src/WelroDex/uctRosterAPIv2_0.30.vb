@@ -53,7 +53,7 @@ Partial Friend Class uctRosterAPIv2_0
                     For iDept As Integer = 0 To sortedDeptsList.Count - 1
                         ' A department counts when restrictions are off, the user is an
                         ' administrator, or it is in the logged-in user's accessible list.
-                        If Not _comodFiles.Access.RestrictDepartments OrElse _comodFiles.Access.IsAdministrator OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(sortedDeptsList(iDept)) Then
+                        If Not _comodFiles.Access.RestrictDepartments OrElse _comodFiles.Access.IsAdmin() OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(sortedDeptsList(iDept)) Then
                             Dim ratioIndex As Integer = FindDepartmentIndex(_comodFiles.Depts.Items, sortedDeptsList(iDept))
                             capacity(i2) += Math.Ceiling(Rostering.Calculations.RosterCalculations2.OverlapHoursForRoleAndDepartment(mRoster.Days(nnow), sd.AddHours(i2), sortedDeptsList(iDept), _comodMain.GetRolesCountedInWorkedHours(mpayUse, False, True))) * _comodFiles.Depts.Items(ratioIndex).Ratio
                             staffCount(i2) += Math.Ceiling(Rostering.Calculations.RosterCalculations2.OverlapHoursForRoleAndDepartment(mRoster.Days(nnow), sd.AddHours(i2), sortedDeptsList(iDept), _comodMain.GetRolesCountedInWorkedHours(mpayUse, False, True)))
@@ -76,7 +76,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         If _comodFiles.Depts.Use AndAlso _comodFiles.Depts.Items.Count > 0 Then
             For iDept As Integer = 0 To sortedDeptsList.Count - 1
-                If Not _comodFiles.Access.RestrictDepartments OrElse _comodFiles.Access.IsAdministrator OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(sortedDeptsList(iDept)) Then
+                If Not _comodFiles.Access.RestrictDepartments OrElse _comodFiles.Access.IsAdmin() OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(sortedDeptsList(iDept)) Then
                     ' Departments already in the filter are covered by the main strip, so only the
                     ' others get their own strip here.
                     If Not msNewDepartmentFilter.Contains(sortedDeptsList(iDept)) Then

@@ -54,7 +54,7 @@ Partial Friend Class uctRosterAPIv2_0
         If tbcRoster.SelectedTab.Name <> tabHours.Name Then
             RaiseEvent SetSortAndDateVisibility(True)
 
-            If _comodFiles.Access.Contains(enumUserPerm.SEE_FINANCIALS) Then
+            If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
                 chkCostPerShift.Visible = True
             Else
                 chkCostPerShift.Visible = False

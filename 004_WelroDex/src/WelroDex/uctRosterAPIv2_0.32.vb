@@ -75,7 +75,7 @@ Partial Friend Class uctRosterAPIv2_0
 
     Private Sub chkCostPerShift_CheckedChanged(sender As Object, e As EventArgs)
         ' Without SEE_FINANCIALS nothing changes and the option is not saved.
-        If Not Access.HasAccess(enumUserPerm.SEE_FINANCIALS) Then Exit Sub
+        If Not Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then Exit Sub
 
         ' This must run before mbCostsShowing is updated, because it compares the checkbox with
         ' the old flag to decide whether to move the labels.

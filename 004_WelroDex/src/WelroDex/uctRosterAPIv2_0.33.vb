@@ -123,7 +123,7 @@ Partial Friend Class uctRosterAPIv2_0
                     ' The public holiday flag is worked out only for roster type 0 and is the same
                     ' for every new row.
                     If CInt(App.RosterHelpers.RosterType) = 0 Then
-                        bH1H2 = IsPublicHoliday(App.RosterHelpers.RosterDate, _comodFiles.PubHols, _comodFiles.LocHols, True)
+                        bH1H2 = IsPubHol(App.RosterHelpers.RosterDate, _comodFiles.PubHols, _comodFiles.LocHols, True)
                     End If
 
                     CreateRosterRow(iShiftIndex, bH1H2, iTotalsLeft, True)

@@ -28,7 +28,7 @@ Partial Class uctRosterAPIv2_0
             ' Admins, and every user when departments are not restricted, get a strip for every
             ' department.
             If _comodFiles.Access.RestrictDepartments Then
-                If _comodFiles.Access.LoggedInUserIsAdmin OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(sCurrentDepartmentStaffView) Then
+                If _comodFiles.Access.IsAdmin() OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(sCurrentDepartmentStaffView) Then
                     iHeight += STAFF_STRIP_HEIGHT
                 End If
             Else
@@ -202,7 +202,7 @@ Partial Class uctRosterAPIv2_0
                         sRemoveFromDepartment = rst.Days(dt).Shifts(iShift).Splits(iNumberOfDepartmentsToRemove).Department
 
                         If sRemoveFromDepartment <> "" Then
-                            If _comodFiles.Depts.ContainsKey(sRemoveFromDepartment) = False Then
+                            If _comodFiles.Depts.IsValidDepartment(sRemoveFromDepartment) = False Then
                                 rst.Days(dt).Shifts(iShift).Splits(iNumberOfDepartmentsToRemove).Department = ""
 
                                 ' One message per department, however many shifts or days lost it.
@@ -232,7 +232,7 @@ Partial Class uctRosterAPIv2_0
                         If _comodMain.InDepartment(sStaffCode, slDepartmentsUserCanSee) = False Then
                             sNewDepartment = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, sStaffCode)
 
-                            If _comodFiles.Depts.ContainsKey(sNewDepartment) OrElse (sCurrent <> "" AndAlso _comodFiles.Depts.Items.Count = 0) Then
+                            If _comodFiles.Depts.IsValidDepartment(sNewDepartment) OrElse (sCurrent <> "" AndAlso _comodFiles.Depts.Items.Count = 0) Then
                                 rst.Days(dt).Shifts(iShift).Splits(iSplit).Department = sNewDepartment
 
                                 ' One message per staff member, however many splits were moved.

@@ -70,7 +70,7 @@ Partial Friend Class uctRosterAPIv2_0
         Dim lClRoster As clRoster
         If GlobalSettings.Roster.EnableBudgetDollarCheck = True Then
             If GlobalSettings.Roster.EnableBudgetDollarCheckByDepartment = True Then
-                lClRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(mRoster.LowerDate, mRoster)
+                lClRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(mRoster.StartDate, mRoster)
                 lBudget = RosterCalculations.RosterHelpers.CalculateBudgetVariances(Me.ParentForm, lClRoster, msNewDepartmentFilter, msAllAccessibleDepartments)
                 ' The header is assigned before any department is checked, so the message is
                 ' non-empty even when the result is False. Callers should rely on the return
@@ -82,20 +82,20 @@ Partial Friend Class uctRosterAPIv2_0
                 ' adds one line, and a zero variance adds nothing.
                 For i As Integer = 0 To lBudget.Count - 1
                     If lBudget(i).Variance > 0 Then
-                        outOverBudgetMessage &= If(_comodFiles.Access.UserPerm.HasFlag(enumUserPerm.SEE_FINANCIALS), lBudget(i).DepartmentName & vbCrLf, lBudget(i).DepartmentName & " is " & Format(lBudget(i).Variance, "C2") & vbCrLf)
+                        outOverBudgetMessage &= If(_comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), lBudget(i).DepartmentName & vbCrLf, lBudget(i).DepartmentName & " is " & Format(lBudget(i).Variance, "C2") & vbCrLf)
                         bOverAll = True
                     End If
                 Next
                 bOut = bOverAll
             Else
-                lClRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(mRoster.LowerDate, mRoster)
+                lClRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(mRoster.StartDate, mRoster)
                 lBudget = RosterCalculations.RosterHelpers.CalculateBudgetVariances(Me.ParentForm, lClRoster, msNewDepartmentFilter, msAllAccessibleDepartments)
                 ' In overall mode only the first variance entry is read. An empty list counts as
                 ' not over budget, and the message is left untouched.
                 If lBudget.Count > 0 Then
                     bOut = lBudget(0).Variance > 0
                     If bOut Then
-                        outOverBudgetMessage = "WARNING: Your roster is over budget!" & If(_comodFiles.Access.UserPerm.HasFlag(enumUserPerm.SEE_FINANCIALS), " Over by: " & Format(lBudget(0).Variance, "C2"), "")
+                        outOverBudgetMessage = "WARNING: Your roster is over budget!" & If(_comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), " Over by: " & Format(lBudget(0).Variance, "C2"), "")
                     End If
                 Else
                     bOut = False
@@ -113,11 +113,11 @@ Partial Friend Class uctRosterAPIv2_0
 
 
     Protected Sub LoadEightOrFourWeekBaseTS() Implements RosterForms.RosterForm.ILeaveView.LoadEightOrFourWeekBaseTS
-        Dim def As PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(mRoster.LowerDate))
+        Dim def As PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(mRoster.StartDate))
         ' The end date is inclusive: +13 covers 14 days for a fortnightly roster and +6 covers 7
         ' days for a weekly one.
-        mEightOrFourWeekBaseTS = TimesheetUtilsv2_0.modAPITimesheetv2_0.GetEightWeekOrFourWeekOr2WeekBaseTS_NEW(_comodMain.BridaToAPIv2_0, mRoster.LowerDate,
-            mRoster.LowerDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), True, _comodFiles.GarviDex.ThisLocationIsPayrollBureau, Cloud.Session.modSession.Username, Not _comodFiles.GarviDex.FortnightlyRoster, def, "", "")
+        mEightOrFourWeekBaseTS = TimesheetUtilsv2_0.modAPITimesheetv2_0.GetEightWeekOrFourWeekOr2WeekBaseTS_NEW(_comodMain.BridaToAPIv2_0, mRoster.StartDate,
+            mRoster.StartDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), True, _comodFiles.GarviDex.ThisLocationIsPayrollBureau, Cloud.Session.modSession.Username, Not _comodFiles.GarviDex.FortnightlyRoster, def, "", "")
     End Sub
 
 #End Region
@@ -177,19 +177,19 @@ Partial Friend Class uctRosterAPIv2_0
         With mRoster
             ' iCount is the last day offset, not a count, so the loop visits 7 or 14 days.
             For iWeek As Integer = 0 To iCount
-                Dim dDate As Date = .LowerDate.AddDays(iWeek)
+                Dim dDate As Date = .StartDate.AddDays(iWeek)
                 ' Every date in the period must already exist in Days, or this lookup fails.
                 For iShifts As Integer = 0 To .Days(dDate).Shifts.Count - 1
                     Dim tS As Roster.Shift = .Days(dDate).Shifts(iShifts)
                     Dim tSB As Roster.Shift = Nothing
                     Dim tSA As Roster.Shift = Nothing
 
-                    tSB = Me.GetPrevDayInfo(tS.StaffCode, Me.LowerDate)
+                    tSB = Me.GetPrevDayInfo(tS.StaffCode, Me.GetCurrentDayIndex())
                     ' Each shift is reconciled with the previous day first and the next day
                     ' second.
                     PayGroupUtilsv2_0.modAPIPayGroupv2_0.UseOverlapSplitsToFixOverNightShift(tS.Splits, tSB.Splits)
 
-                    tSA = Me.GetNextDayInfo(tS.StaffCode, Me.LowerDate)
+                    tSA = Me.GetNextDayInfo(tS.StaffCode, Me.GetCurrentDayIndex())
                     PayGroupUtilsv2_0.modAPIPayGroupv2_0.UseOverlapSplitsToFixOverNightShift(tS.Splits, tSA.Splits)
                 Next
             Next

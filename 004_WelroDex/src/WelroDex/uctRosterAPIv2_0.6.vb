@@ -252,7 +252,7 @@ Partial Friend Class uctRosterAPIv2_0
         blnPublicHoliday = False
         ' Only the period's first date is checked, and every row receives that one flag.
         If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
-            blnPublicHoliday = IsPublicHoliday(App.RosterHelpers.RosterDate, PubHols, LocHols, True)
+            blnPublicHoliday = IsPubHol(App.RosterHelpers.RosterDate, PubHols, LocHols, True)
         End If
 
         ' Rows are created only up to SHIFT_SELECTOR_COUNT, so trailing array slots stay empty in

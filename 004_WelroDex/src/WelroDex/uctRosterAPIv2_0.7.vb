@@ -121,7 +121,7 @@ Namespace WelroDex
             End If
 
             For dept = 0 To sortedDeptsList.Count - 1
-                If _comodFiles.Access.UseSecurity AndAlso Not _comodFiles.Access.LoggedInUserIsAdmin Then
+                If _comodFiles.Access.RestrictDepartments AndAlso Not _comodFiles.Access.IsAdmin() Then
 
                     ' Departments the user cannot access get no label or strip, and yPos does not
                     ' advance, so the remaining strips stay packed with no gaps.

@@ -222,6 +222,30 @@ Partial Class uctRosterAPIv2_0
     Friend Shared Function IsStaffTerminated(ByVal entry As Object) As Boolean
         Return Global.WelroDex.frmSMSSend.IsStaffTerminated(entry)
     End Function
+
+    Friend Shared Function GetRebrandBackColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+    End Function
+
+    Friend Shared Function GetRebrandForeColour() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_FG
+    End Function
+
+    Friend Shared Function FindDepartmentIndex(ByVal departments As Object, ByVal name As Object) As Integer
+        Return DirectCast(departments, Global.WelroDex.clGarviDexSettings.clDepartments).IndexOf(CStr(name))
+    End Function
+
+    Friend Shared Function GetStaffIndex(ByVal staff As Object, ByVal staffCode As Object, ByVal includeTerminated As Boolean) As Integer
+        Return DirectCast(staff, Global.WelroDex.clStaff).IndexOf(CStr(staffCode), includeTerminated)
+    End Function
+
+    Friend Shared Function GetGroupAtPeriodStart(ByVal groups As Object, ByVal periodStartDate As Date) As Object
+        Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.GetGroupsAt(groups, periodStartDate)
+    End Function
+
+    Friend Shared Function IsSystemEngineerAccess(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
+    End Function
 End Class
 
 End Namespace

@@ -83,7 +83,7 @@ Partial Public Class uctSales
 
     Public Sub NewLookSetGridStyle()
         Dim fontGridExtra As Single = 12
-        Utils.SetGridStyle(Me.ParentForm, CType(grdSales, C1FlexGrid), lblCalc.Font, fontGridExtra)
+        FontApplier.GridStyler.ApplyGridStyle(Me.ParentForm, CType(grdSales, C1FlexGrid), lblCalc.Font, fontGridExtra)
 
     End Sub
 

@@ -37,7 +37,7 @@ Partial Public Class uctSales
         dblValue = 0
         ' If the conversion throws, dblValue stays 0 and the cell shows blank.
         Try
-            dblValue = util.ToDouble(FromValue)
+            dblValue = util.ToDbl(FromValue)
         Catch ex As Exception
         End Try
 

@@ -56,7 +56,7 @@ Partial Public Class uctSales
                 iCol = grdSales.Cols.IndexOf(sCtl)
                 ' An empty result means the cell has no value, and that day is left out of the
                 ' totals.
-                sValue = oUtils.ToDouble(grdSales.Rows(r).Item(iCol))
+                sValue = oUtils.ToDbl(grdSales.Rows(r).Item(iCol))
                 If sValue <> "" Then
                     'the first seven days belong to week 1
                     If nLoopCtr < 7 Then
@@ -166,8 +166,8 @@ Partial Public Class uctSales
 
         ouUtils = New Utils
 
-        strSales = ouUtils.ToDouble(grdSales.Rows(TopRowIndex + SalesLineOffset).Item(ColIndex))
-        strlabourHrs = ouUtils.ToDouble(grdSales.Rows(TopRowIndex + LaburHrsLineOffset).Item(ColIndex))
+        strSales = ouUtils.ToDbl(grdSales.Rows(TopRowIndex + SalesLineOffset).Item(ColIndex))
+        strlabourHrs = ouUtils.ToDbl(grdSales.Rows(TopRowIndex + LaburHrsLineOffset).Item(ColIndex))
 
         ' A blank cell counts as 0.
         sngSales = CSng(IIf(strSales = "", 0, strSales))

@@ -15,6 +15,8 @@ Partial Public Class uctSales
     Private Const gsCURRENCY_SHORT_FORMAT As String = "$#,##0"
     Private Const gsPRJLBL As String = "Total"
     Private Const gsPROLBL As String = "Total"
+    ''' <summary>The product line that starts the footer of a printed sales table.</summary>
+    Private ReadOnly REPORT_TRADEMARK As String = Application.ProductName & " - "
 
     Private Function FormatCellValue(ByVal RowIndex As Integer, _
                                      ByVal FromValue As Object) As String
@@ -44,7 +46,7 @@ Partial Public Class uctSales
         ' If the conversion throws, val stays 0 and the cell shows blank.
         val = 0
         Try
-            val = uts.ToDouble(FromValue)
+            val = uts.ToDbl(FromValue)
         Catch ex As Exception
             'do nothing...
         End Try

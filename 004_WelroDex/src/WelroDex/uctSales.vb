@@ -297,5 +297,17 @@ Partial Public Class uctSales
     Friend Shared Sub SetTotalBudgetWages(ByVal target As Object, ByVal value As Decimal)
         DirectCast(target, uctSales).TotalBudgetWages = value
     End Sub
+
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function IsAllowed(ByVal access As Object, ByVal action As Global.WelroDex.enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, action)
+    End Function
+
+    Friend Shared Function CountValues(ByVal list As Object) As Integer
+        Return DirectCast(list, ICollection).Count
+    End Function
 End Class
 End Namespace

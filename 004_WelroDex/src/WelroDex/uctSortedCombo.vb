@@ -302,6 +302,19 @@ Public Class uctSortedCombo
         End Set
     End Property
 
+    ''' <summary>
+    ''' The selected index, read or set by indexing the control: cbo(False) reads it, and
+    ''' cbo(True) = 2 selects without raising SelectedIndexChanged, as SelectedIndex does.
+    ''' </summary>
+    Default Property Item(ByVal DoNotFireEvent As Boolean) As Integer
+        Get
+            Return SelectedIndex(DoNotFireEvent)
+        End Get
+        Set(ByVal Value As Integer)
+            SelectedIndex(DoNotFireEvent) = Value
+        End Set
+    End Property
+
     ReadOnly Property KeyValue(ByVal Index As Integer) As Object
         Get
             ' An index at or past Count returns Nothing. A negative index reaches the List

@@ -51,7 +51,7 @@ Partial Friend Class uctWelcome
         Me.lnkWeb = New System.Windows.Forms.LinkLabel()
         Me.lblPubHols = New System.Windows.Forms.Label()
         Me.pbNewimg = New System.Windows.Forms.PictureBox()
-        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.uctwelcome_tooltip = New System.Windows.Forms.ToolTip(Me.components)
         Me.UCTWelcomeSwitchSites = New System.Windows.Forms.ComboBox()
         Me.grpRotate.SuspendLayout()
         Me.grpTemplate.SuspendLayout()

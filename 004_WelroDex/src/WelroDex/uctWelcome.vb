@@ -124,5 +124,17 @@ Partial Class uctWelcome
     Friend Shared Function GetRosterStartDate(ByVal target As Object) As Date
         Return DirectCast(target, ObsaTo.Core.RosterListItem).StartDate
     End Function
+
+    Friend Shared Function GetSiteCodeForSportal() As String
+        Return Global.WelroDex.modSportal.SiteCodeForSportal()
+    End Function
+
+    Friend Shared Function IsAdministrator(ByVal access As Object) As Boolean
+        Return DirectCast(access, Global.WelroDex.clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function IsUserPermitted(ByVal access As Object, ByVal action As Global.WelroDex.enumUserPerm) As Boolean
+        Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, action)
+    End Function
 End Class
 End Namespace

@@ -109,7 +109,7 @@ Public Class uct_SimpleSalonRosterTypeToRoleMapping
         Dim newMap As clSimpleSalonRosterRoleMappings.RoleMap
         ' The JSON round-trip makes a separate copy, so edits here leave RoleMapping unchanged
         ' until the caller applies the result.
-        newMap = JsonHelpers.JsonHelper.Deserialize(Of clSimpleSalonRosterRoleMappings.RoleMap)(JsonHelpers.JsonHelper.Serialize(Me.RoleMapping))
+        newMap = JsonHelpers.JsonHelper.FROMJS(Of clSimpleSalonRosterRoleMappings.RoleMap)(JsonHelpers.JsonHelper.JS(Me.RoleMapping))
 
         newMap.DoNotApplyInBridaTo = cboAction.SelectedIndex = dropdownConstants.DO_NOTE_SEND_TO_BRIDATO
         newMap.Create_as_Allowance = chkCreateIfmissing.Checked

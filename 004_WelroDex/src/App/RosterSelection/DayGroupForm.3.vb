@@ -498,5 +498,13 @@ Partial Class DayGroupForm
     Friend Shared Sub SetSelectAllButton2(ByVal target As Object, ByVal value As Object)
         DirectCast(target, DayGroupForm).nlbtnSelectAll = DirectCast(value, WelroDex.NewButton)
     End Sub
+
+    Friend Shared Sub SetComboItemChecked(ByVal combo As Object, ByVal index As Integer, ByVal checked As Boolean)
+        DirectCast(combo, Global.WelroDex.NewCombo).SetItemChecked(index, checked)
+    End Sub
+
+    Friend Shared Sub SetChecklistItemChecked(ByVal checklist As Object, ByVal index As Integer, ByVal value As Boolean)
+        DirectCast(checklist, Global.WelroDex.uctComboboxChecklist).SetItemChecked(index, value)
+    End Sub
 End Class
 End Namespace

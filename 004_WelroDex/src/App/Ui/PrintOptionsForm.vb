@@ -243,5 +243,13 @@ Partial Friend Class PrintOptionsForm
     Friend Shared Sub SetWeeksList(ByVal target As Object, ByVal value As Object)
         DirectCast(target, PrintOptionsForm).WeeksList = DirectCast(value, ListView)
     End Sub
+
+    Friend Shared Sub SaveLocalOptions(ByVal form As Object)
+        Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
+    End Sub
+
+    Friend Shared Sub SetButtonVisualStyle(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, ButtonBase).UseVisualStyleBackColor = value
+    End Sub
 End Class
 End Namespace

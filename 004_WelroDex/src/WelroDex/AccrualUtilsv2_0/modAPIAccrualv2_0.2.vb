@@ -22,7 +22,7 @@ Partial Public Module modAPIAccrualv2_0
             Dim lStaffId As Long = SiteAccruals.Items(FOR_EACH_SITE).StaffId
             ' The staff code is the id as text, for example 42 becomes "42".
             clEntry.StaffCode = CStr(lStaffId)
-            Dim iStaffIndex As Integer = staffList.IndexOfStaff(CStr(lStaffId), True)
+            Dim iStaffIndex As Integer = IndexOfStaff(staffList, CStr(lStaffId), True)
             Dim lGroupIndex As Integer = -1
             ' If the staff member is missing from staffList, or their pay group is not found,
             ' lGroupIndex stays -1. The adjustment then gets neither IsDay nor IsWeek set here.
@@ -169,7 +169,7 @@ Partial Public Module modAPIAccrualv2_0
                 For intAccrual = .Items.Count - 1 To 0 Step -1
                     Dim accrualName As String = .Items.Keys(intAccrual)
                     'if there is no accrual for the person:passcode, remove it as well.
-                    If groupAccrual.IndexOfAccrual(accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
+                    If PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfAccrual(groupAccrual, accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
                 Next
             End If
         End With
@@ -190,7 +190,7 @@ Partial Public Module modAPIAccrualv2_0
                 For intAccrual = .Items.Count - 1 To 0 Step -1
                     Dim accrualName As String = .Items.Keys(intAccrual)
                     'if there is no accrual for the person:passcode, remove it as well.
-                    If groupAccrual.IndexOfAccrual(accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
+                    If PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfAccrual(groupAccrual, accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
                 Next
             End If
         End With
@@ -211,7 +211,7 @@ Partial Public Module modAPIAccrualv2_0
                 For intAccrual = .Items.Count - 1 To 0 Step -1
                     Dim accrualName As String = .Items.Keys(intAccrual)
                     'if there is no accrual for the person:passcode, remove it as well.
-                    If groupAccrual.IndexOfAccrual(accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
+                    If PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfAccrual(groupAccrual, accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
                 Next
             End If
         End With

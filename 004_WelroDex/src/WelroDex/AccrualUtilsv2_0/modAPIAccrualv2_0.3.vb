@@ -29,7 +29,7 @@ Partial Public Module modAPIAccrualv2_0
             Dim sDeptDefault As String = GetDefaultDepartment(stfUse.Items(s), SiteCode, SiteUserSettings.Departments)
             ' Only staff whose main site is this site and who are employed at some point within
             ' the period are processed.
-            If ThisIsMainSiteForStaffMember(stfUse.Items(s), SiteCode, SiteGarviDex) AndAlso Not WasTerminatedBefore(stfUse.Items(s), tStartDate) AndAlso Not WillStartAfter(stfUse.Items(s), tEndDate) Then
+            If StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.ThisIsMainSiteForStaffMember(stfUse.Items(s), SiteCode, SiteGarviDex) AndAlso Not WasTerminatedBefore(stfUse.Items(s), tStartDate) AndAlso Not WillStartAfter(stfUse.Items(s), tEndDate) Then
                 Dim g As Integer = IndexOfGroup(payUse, stfUse.Items(s).PayGroup)
                 If g <> -1 Then
                     Dim row As CollatedTimesheetRow = Nothing

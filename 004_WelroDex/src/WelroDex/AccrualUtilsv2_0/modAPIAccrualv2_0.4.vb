@@ -34,7 +34,7 @@ Partial Public Module modAPIAccrualv2_0
             Dim sName As String = stf.FirstName & " " & stf.Surname
             Dim sDefDept As String = GetDefaultDepartment(stf, SiteCode, SiteUserSettings.Departments)
             ' When staff can belong to several stores, only their main site processes them.
-            If Not ThisIsMainSiteForStaffMember(stf, SiteCode, SiteGarviDex) AndAlso SiteGarviDex.AllowAssigningStaffToMultipleStores Then Continue For
+            If Not StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.ThisIsMainSiteForStaffMember(stf, SiteCode, SiteGarviDex) AndAlso SiteGarviDex.AllowAssigningStaffToMultipleStores Then Continue For
             If WasTerminatedBefore(stf, tStartDate) OrElse WillStartAfter(stf, tEndDate) Then Continue For
             Dim PayInd As Integer = IndexOfGroup(payUse, stf.PayGroup)
             If PayInd = -1 Then Continue For

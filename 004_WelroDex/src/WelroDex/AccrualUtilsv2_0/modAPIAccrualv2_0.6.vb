@@ -72,7 +72,7 @@ Partial Public Module modAPIAccrualv2_0
 
         ' IncludeRoleMinutes is read as the success flag in every call result here. A Nothing
         ' result makes the method return False without showing a message.
-        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ProcessWriteTimesheetAdjustments, Info, PROCESS_STRING, , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
+        Info = CType(_comodLockForm.DoProcess(Form, AddressOf WriteAccrualEntries, Info, PROCESS_STRING, "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
 
         If Info Is Nothing Then
 
@@ -125,7 +125,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With 'Info
 
-        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ProcessGetAccrualBalancesAtEndDateOfLastTSProcessed, Info, PROCESS_STRING, , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
+        Info = CType(_comodLockForm.DoProcess(Form, AddressOf LoadBalancesAtEndDate, Info, PROCESS_STRING, "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
 
         If Info Is Nothing Then
 
@@ -182,7 +182,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With 'Info
 
-        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ProcessGetAccrualBalancesAtEndDateOfLastTSProcessedAndStaffAndGarviDexSettings, Info, PROCESS_STRING, , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
+        Info = CType(_comodLockForm.DoProcess(Form, AddressOf LoadBalancesAndSettingsAtEndDate, Info, PROCESS_STRING, "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
 
         If Info Is Nothing Then
 
@@ -237,7 +237,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With 'Info
 
-        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ProcessReverseEntriesFromTimesheet, Info, PROCESS_STRING, , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
+        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ReverseAccrualEntries, Info, PROCESS_STRING, "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
 
         If Info Is Nothing Then
 
@@ -290,7 +290,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With 'Info
 
-        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ProcessGetAccrualBalances, Info, PROCESS_STRING, , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
+        Info = CType(_comodLockForm.DoProcess(Form, AddressOf LoadBalancesAtDate, Info, PROCESS_STRING, "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
 
         If Info Is Nothing Then
 
@@ -345,7 +345,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With 'Info
 
-        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ProcessGetAccrualBalances, Info, PROCESS_STRING, , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
+        Info = CType(_comodLockForm.DoProcess(Form, AddressOf LoadBalancesAtDateFiltered, Info, PROCESS_STRING, "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualCallResult)
 
         If Info Is Nothing Then
 
@@ -407,7 +407,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With 'Info
 
-        Info = CType(_comodLockForm.DoProcess(Form, AddressOf ProcessGetAccrualBalancesForStaffMember, Info, PROCESS_STRING, , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
+        Info = CType(_comodLockForm.DoProcess(Form, AddressOf LoadStaffAccruals, Info, PROCESS_STRING, "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
 
         If Info Is Nothing Then
 

@@ -40,7 +40,7 @@ Partial Public Module modAPIAccrualv2_0
 
         ' A Nothing result from DoProcess makes this function return False without showing any
         ' message of its own.
-        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf ReadSub, oWork, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
+        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf LoadStaffAccruals, oWork, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
 
         If oWork Is Nothing Then
 
@@ -110,7 +110,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With
 
-        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf ReadSub, oWork, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
+        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf LoadStaffAccruals, oWork, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
 
         If oWork Is Nothing Then
 
@@ -174,7 +174,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With
 
-        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf ReadSub, oWork, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
+        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf LoadStaffAccruals, oWork, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
 
         If oWork Is Nothing Then
 
@@ -240,7 +240,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With
 
-        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf WriteSub, oWork, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
+        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf ReplaceStaffAccruals, oWork, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages), AccrualListResult)
 
         If oWork Is Nothing Then
 
@@ -316,7 +316,7 @@ Partial Public Module modAPIAccrualv2_0
 
         End With
 
-        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf SetAccrualBalancesSub, oWork, , , , ReEnableControlsOnSuccess), AccrualListResult)
+        oWork = CType(_comodLockForm.DoProcess(Form, AddressOf SetBalances, oWork, "", "", False, ReEnableControlsOnSuccess), AccrualListResult)
 
         If oWork Is Nothing Then
 
@@ -383,7 +383,7 @@ Partial Public Module modAPIAccrualv2_0
             .Api = BridaToAPIv2_0
         End With
 
-        oWork = CType(_comodLockForm.DoProcess(Nothing, AddressOf WriteTimesheetAdjustmentsSub, oWork,,,, True), AccrualCallResult)
+        oWork = CType(_comodLockForm.DoProcess(Nothing, AddressOf WriteAccrualEntries, oWork, "", "", False, True), AccrualCallResult)
 
         ' When DoProcess returns Nothing, outError is left untouched, so the caller gets False
         ' with whatever outError held before.
@@ -442,7 +442,7 @@ Partial Public Module modAPIAccrualv2_0
             .Api = BridaToAPIv2_0
         End With
 
-        oWork = CType(_comodLockForm.DoProcess(Nothing, AddressOf GetAccrualBalancesAtEndDateOfLastTSProcessedSub, oWork,,,, True), AccrualCallResult)
+        oWork = CType(_comodLockForm.DoProcess(Nothing, AddressOf LoadBalancesAtEndDate, oWork, "", "", False, True), AccrualCallResult)
 
         If oWork Is Nothing Then
 

@@ -15,7 +15,7 @@ Partial Public Module modAPIAccrualv2_0
         ' success test, and its SiteCode holds the error text.
         myP.StaffCode = SiteName
         myP.Api = BridaToAPIv2_0
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf GetAccrualBalancesAtEndDateOfLastTSProcessedAndStaffAndGarviDexSettingsDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf LoadBalancesAndSettingsAtEndDate, myP, "", "", False, True, False)
 
         ' A Nothing result returns False without touching outError, so callers must not assume
         ' outError explains every failure.
@@ -51,7 +51,7 @@ Partial Public Module modAPIAccrualv2_0
         myP.StaffCode = SiteName
         myP.AfterDate = TimesheetEndDate
         myP.Api = BridaToAPIv2_0
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf ReverseEntriesFromTimesheetDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf ReverseAccrualEntries, myP, "", "", False, True, False)
 
         If myP IsNot Nothing Then
             If myP.IncludeRoleMinutes Then
@@ -77,7 +77,7 @@ Partial Public Module modAPIAccrualv2_0
         myP.StaffCode = SiteName
         myP.AfterDate = AtEndOfDay
         myP.Api = BridaToAPIv2_0
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf GetAccrualBalancesDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf LoadBalancesAtDate, myP, "", "", False, True, False)
 
         If myP IsNot Nothing Then
             If myP.IncludeRoleMinutes Then
@@ -110,7 +110,7 @@ Partial Public Module modAPIAccrualv2_0
         myP.ItemId = StaffId
         myP.AfterDate = AtEndOfDay
         myP.Api = BridaToAPIv2_0
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf GetSingleStaffAccrualBalancesDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf LoadBalancesAtDateFiltered, myP, "", "", False, True, False)
 
         If myP IsNot Nothing Then
             If myP.IncludeRoleMinutes Then
@@ -143,7 +143,7 @@ Partial Public Module modAPIAccrualv2_0
         myP.Id = StaffId
         myP.IsRefreshed = ForDisplay
         myP.Api = BridaToAPIv2_0
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf ReadAccrualsForStaffDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf LoadStaffAccruals, myP, "", "", False, True, False)
 
         If myP IsNot Nothing Then
             If myP.IsActive Then
@@ -183,7 +183,7 @@ Partial Public Module modAPIAccrualv2_0
         myP.Id = StaffId
         myP.IsRefreshed = ForDisplay
         myP.Api = BridaToAPIv2_0
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf ReadAccrualsForStaffDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf LoadStaffAccruals, myP, "", "", False, True, False)
 
         If myP IsNot Nothing Then
             If myP.IsActive Then
@@ -219,7 +219,7 @@ Partial Public Module modAPIAccrualv2_0
         myP.PreviousItem = ChangedAccruals
         myP.Api = BridaToAPIv2_0
         myP.LocalCopy = New ObsaTo.Core.LocalCopyRefresh(True)
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf WriteAccrualsForStaffDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf ReplaceStaffAccruals, myP, "", "", False, True, False)
 
         If myP IsNot Nothing Then
             If myP.IsActive Then
@@ -259,7 +259,7 @@ Partial Public Module modAPIAccrualv2_0
         myP.StartDate = EffectiveAtEndOfDay
         myP.SiteBalances = SetTo
         myP.Api = BridaToAPIv2_0
-        myP = _comodLockForm.DoProcess(Nothing, AddressOf SetAccrualBalancesDelegated, myP, "", "", False, True, False)
+        myP = _comodLockForm.DoProcess(Nothing, AddressOf SetBalances, myP, "", "", False, True, False)
 
         If myP IsNot Nothing Then
             If myP.IsActive Then

@@ -282,7 +282,7 @@ Namespace WelroDex.AccrualUtilsv2_0
                 If staffIdx <> -1 Then
                     staffMember = lstaff.Items(staffIdx)
                     If Not WasStaffTerminatedBefore(staffMember, StartDate) Then
-                        If Not StaffStartsAfter(staffMember, adjEndDate) Then
+                        If Not StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.WillStartAfter(staffMember, adjEndDate) Then
                             ApplyRoleAccrualAdjustments(staffMember, adjustments, submitted, lGroups, rowIdx, adjEndDate)
                         End If
                     End If
@@ -323,7 +323,7 @@ Namespace WelroDex.AccrualUtilsv2_0
 
             ' The bureau writes a Bureaushift timesheet and other sites a RosteredShift one. The
             ' overall result is the result of this write.
-            If TimesheetUtilsv2_0.modAPITimesheetv2_0.Write(WageLochAPI, SiteGarviDex, SiteName, If(isBureau, Core.TimesheetType.Bureaushift, Core.TimesheetType.RosteredShift),
+            If TimesheetUtilsv2_0.modAPITimesheetv2_0.Write(WageLochAPI, SiteGarviDex, SiteName, If(isBureau, Core.TimesheetType.PAYROLL, Core.TimesheetType.ORIGINAL),
                                 StartDate, OrigSubmittedv2_0, accrualBalancesTimesheet, outError) Then
                 ProcessAccrualsAndRecordOnLockedTimesheet = True
             Else

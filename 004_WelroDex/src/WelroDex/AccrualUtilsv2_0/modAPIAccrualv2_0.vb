@@ -183,7 +183,7 @@ Partial Public Module modAPIAccrualv2_0
             Dim staffId As Long = staff.StaffId
             entry.StaffCode = CStr(staffId)
             ' now we have a staff member, we need the payGroup index, so we have access to accrual settings
-            Dim staffIndexForStaffList As Integer = GetIndexOfStaffMember(staffList, CStr(staffId), True)
+            Dim staffIndexForStaffList As Integer = IndexOfStaff(staffList, CStr(staffId), True)
             Dim payGroupIndex As Integer = -1
             ' A staff member absent from staffList keeps payGroupIndex at -1. Their balances are
             ' still printed, but without the day or week flag.

@@ -27,7 +27,7 @@ Partial Public Module modAPIAccrualv2_0
         Public SiteBalances As ObsaTo.Core.SiteAccrualBalances
         Public StaffList As ObsaTo.Core.StaffList
         Public Accruals As ObsaTo.Core.AccrualsList
-        Public Settings As ObsaTo.Core.GarviDexSettings
+        Public GarviDexSettings As ObsaTo.Core.GarviDexSettings
         Public SiteCode As String
         Public IncludeRoleMinutes As Boolean
         Public Api As Core

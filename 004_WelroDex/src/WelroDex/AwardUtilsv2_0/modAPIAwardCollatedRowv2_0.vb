@@ -985,7 +985,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                     End If
                                     NextDayOTMinutes += (Shift.Splits(i).EndTime - Shift.Splits(i).StartTime).TotalMinutes
                                 ElseIf Shift.Splits(i).EndTime > OnDate.AddDays(1).Date Then
-                                    Dim NextDayOverlap As Integer = OverlapMinutes(Shift.Splits(i).StartTime, Shift.Splits(i).EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
+                                    Dim NextDayOverlap As Integer = modAPITimesheetv2_0.OverlapMinutes(Shift.Splits(i).StartTime, Shift.Splits(i).EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
                                     If NextDayOverlap > 0 Then
                                         NextDayOTMinutes += NextDayOverlap
                                         If ActuallyDoMarking Then
@@ -998,7 +998,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                 ' entirely.
                                 If Shift.Splits(i).StartTime < OnDate.AddDays(1).Date Then
                                     If Shift.Splits(i).EndTime > OnDate.AddDays(1).Date Then
-                                        Dim NextDayOverlap As Integer = OverlapMinutes(Shift.Splits(i).StartTime, Shift.Splits(i).EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
+                                        Dim NextDayOverlap As Integer = modAPITimesheetv2_0.OverlapMinutes(Shift.Splits(i).StartTime, Shift.Splits(i).EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
                                         If NextDayOverlap > 0 Then
                                             Dim ThisDayMinutes As Integer = (Shift.Splits(i).EndTime - Shift.Splits(i).StartTime).TotalMinutes - NextDayOverlap
                                             NextDayOTMinutes += ThisDayMinutes
@@ -1062,7 +1062,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                     End If
                                 End If
                             ElseIf s.EndTime > OnDate.AddDays(1).Date Then
-                                Dim InMaximumTimeMinutes As Integer = OverlapMinutes(s.StartTime, s.EndTime, OnDate.AddDays(1).Date, MaximumTime.AddDays(1))
+                                Dim InMaximumTimeMinutes As Integer = modAPITimesheetv2_0.OverlapMinutes(s.StartTime, s.EndTime, OnDate.AddDays(1).Date, MaximumTime.AddDays(1))
                                 If InMaximumTimeMinutes > 0 Then
                                     InMaximumTimeOTMinutes += InMaximumTimeMinutes
                                     If ActuallyDoMarking Then
@@ -1106,7 +1106,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                 ' OT.
                                 If s.EndTime > OnDate.AddDays(1).Date Then
                                     Dim ThisDayMinutes As Integer = MinutesAfter(s.StartTime, s.EndTime, MinimumTime)
-                                    Dim NextDayOverlap As Integer = OverlapMinutes(s.StartTime, s.EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
+                                    Dim NextDayOverlap As Integer = modAPITimesheetv2_0.OverlapMinutes(s.StartTime, s.EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
                                     If NextDayOverlap > 0 Then ThisDayMinutes -= NextDayOverlap
                                     If ThisDayMinutes > 0 Then
                                         InMinimumTimeOTMinutes += ThisDayMinutes
@@ -1146,7 +1146,7 @@ Public Module modAPIAwardCollatedRowv2_0
                         Dim s = Shift.Splits(i)
                         If Not s.IsOT AndAlso IncludeInSplitsToProcess(s.IsPH, SplitsToProcess) Then
                             If Split24HrWrapOntoNextDay Then
-                                Dim NextDayMinutes As Integer = OverlapMinutes(s.StartTime, s.EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
+                                Dim NextDayMinutes As Integer = modAPITimesheetv2_0.OverlapMinutes(s.StartTime, s.EndTime, OnDate.AddDays(1).Date, OnDate.AddDays(2).Date)
                                 If ProcessNextDayPortionOnly Then
                                     If NextDayMinutes > 0 Then
                                         InMinimumTimeOTMinutes += NextDayMinutes
@@ -1155,7 +1155,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                         End If
                                     End If
                                 Else
-                                    Dim InMinimumTimeMinutes As Integer = OverlapMinutes(s.StartTime, s.EndTime, MinimumTime, MaximumTime)
+                                    Dim InMinimumTimeMinutes As Integer = modAPITimesheetv2_0.OverlapMinutes(s.StartTime, s.EndTime, MinimumTime, MaximumTime)
                                     ' In this-day mode, the next-day overlap is taken off the
                                     ' window overlap.
                                     If NextDayMinutes > 0 Then InMinimumTimeMinutes -= NextDayMinutes
@@ -1171,7 +1171,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                     End If
                                 End If
                             Else
-                                Dim InMinimumTimeMinutes As Integer = OverlapMinutes(s.StartTime, s.EndTime, MinimumTime, MaximumTime)
+                                Dim InMinimumTimeMinutes As Integer = modAPITimesheetv2_0.OverlapMinutes(s.StartTime, s.EndTime, MinimumTime, MaximumTime)
                                 If InMinimumTimeMinutes > 0 Then
                                     Dim InMinimumTimeMinutesStart As Date = MinimumTime
                                     If s.StartTime > InMinimumTimeMinutesStart Then InMinimumTimeMinutesStart = s.StartTime

@@ -1,8 +1,8 @@
 Imports RemoteRequests
-Imports WelroDex.DramerexRestAPI.restAPIBlob
+Imports WelroDex.SportalRestAPI.restAPIBlob
 Imports ObsaTo
 
-Namespace WelroDex.DramerexRestAPI
+Namespace WelroDex.SportalRestAPI
     ''' <summary>
     ''' Holds the sections asked for by a restBridaToCombinedRequest. PubHols and LocHols share the
     ''' Core.PubHols type.
@@ -78,11 +78,11 @@ Namespace WelroDex.DramerexRestAPI
             If CommandString = "" Then Return
             ' The command is kept only in scrambled form. ActualCommandString is the way to read
             ' it back.
-            Command = modDramerex_SharedClasses.ScrambleDataStr(CommandString)
+            Command = modSportal_SharedClasses.ScrambleDataStr(CommandString)
             CommandType = WhatCmd
         End Sub
         Public Function ActualCommandString() As String
-            ActualCommandString = modDramerex_SharedClasses.UnScrambleDataStr(Command)
+            ActualCommandString = modSportal_SharedClasses.UnScrambleDataStr(Command)
         End Function
     End Class
 

@@ -3,7 +3,7 @@ Imports System.Xml.Serialization
 Imports System.Convert
 Imports System.Security.Cryptography
 
-Namespace WelroDex.DramerexRestAPI
+Namespace WelroDex.SportalRestAPI
 Public Module modDramerexFileStore
     <Serializable()> Public Class DramerexFileStore
         ' fields
@@ -137,7 +137,7 @@ Public Module modDramerexFileStore
             If FileStoreFileName <> "" Then
                 this_sql = this_sql & " and dramerex_filestore_filename = '" & SqlText(Me.FileStoreFileName) & "'"
             End If
-            If Not modDramerex.Run_DramerexSqlCmd(this_sql) Is Nothing Then
+            If Not modSportal.Run_SportalSqlCmd(this_sql) Is Nothing Then
                 bResult = True
             Else
                 bResult = False
@@ -147,7 +147,7 @@ Public Module modDramerexFileStore
         Public Function DeleteFolderFromServer() As Boolean
             Dim bResult As Boolean = True
             Dim sDeleteSql As String = "delete from dramerex_filestore where dramerex_filestore_virtual_storage_path = '" & SqlText(Me.VirtualStoragePath) & "' and dramerex_filestore_site_code = '" & SqlText(Me.FileStoreSiteCode) & "'"
-            If Not modDramerex.Run_DramerexSqlCmd(sDeleteSql) Is Nothing Then
+            If Not modSportal.Run_SportalSqlCmd(sDeleteSql) Is Nothing Then
                 bResult = True
             Else
                 bResult = False
@@ -158,7 +158,7 @@ Public Module modDramerexFileStore
             Dim dt As DataTable
             Dim sql As String = "select * from dramerex_filestore where dramerex_filestore_virtual_storage_path = '" & SqlText(Me.VirtualStoragePath) & "' and dramerex_filestore_original_MD5 = '" & SqlText(MD5Str) & "' and dramerex_filestore_site_code = '" & SqlText(SiteCode) & "'"
 
-            dt = restModDramerex.Get_DramerexTable(sql)
+            dt = restModSportal.Get_SportalTable(sql)
             If dt Is Nothing Then
                 Return False
             End If
@@ -168,7 +168,7 @@ Public Module modDramerexFileStore
 
             Dim sScrambledData As String = CType(dt.Rows(0)("dramerex_filestore_file_data"), String)
             ' unscramble the scrambled data...
-            Me.FileStoreFile = modDramerex_SharedClasses.UnScrambleDataStr(sScrambledData)
+            Me.FileStoreFile = modSportal_SharedClasses.UnScrambleDataStr(sScrambledData)
             Me.VirtualStoragePath = CType(dt.Rows(0)("dramerex_filestore_virtual_storage_path"), String)
             Me.FileStoreFileName = CType(dt.Rows(0)("dramerex_filestore_filename"), String)
             Me.FileStoreId = CType(dt.Rows(0)("dramerex_filestore_id"), Long)
@@ -181,7 +181,7 @@ Public Module modDramerexFileStore
             Dim sScrambledData As String = ""
             Dim sResult As String
             ' scramble the unscrambled data for writing...
-            sScrambledData = modDramerex_SharedClasses.ScrambleDataStr(Me.FileStoreFile)
+            sScrambledData = modSportal_SharedClasses.ScrambleDataStr(Me.FileStoreFile)
 
             sql = "insert into dramerex_filestore(dramerex_filestore_site_code, dramerex_filestore_original_MD5, dramerex_filestore_file_data, dramerex_filestore_virtual_storage_path, dramerex_filestore_filename) values('" & _
                 SqlText(SiteCode) & "','" & _
@@ -189,7 +189,7 @@ Public Module modDramerexFileStore
                 sScrambledData & ", '" & _
                 SqlText(Me.VirtualStoragePath) & "', '" & _
                 SqlText(Me.FileStoreFileName) & "')"
-            sResult = modDramerex.Run_DramerexSqlCmd(sql)
+            sResult = modSportal.Run_SportalSqlCmd(sql)
 
             If sResult Is Nothing Then
                 Throw New Exception("Sql could not be generated : " & sql)

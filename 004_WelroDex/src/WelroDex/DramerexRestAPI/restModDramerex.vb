@@ -1,18 +1,18 @@
 Imports ObsaTo.Core
 
-Namespace WelroDex.DramerexRestAPI
+Namespace WelroDex.SportalRestAPI
 
-Module restModDramerex
+Module restModSportal
 
     'Asks for the combined WageLoch details for a site code (pay details, user settings, pay groups, holidays and mappings as requested).
-    'The returning object is a restWageLochCombinedResult serialised back across the pipe to us (the site), or Nothing.
-    Public Function GetWageLochCombined(SiteCode As String, getGarvidex As Boolean, getPaydetails As Boolean, getusersettings As Boolean, getpaygroups As Boolean, getpubhols As Boolean, getlochols As Boolean, getMappings As Boolean) As restWageLochCombinedResult
+    'The returning object is a restBridaToCombinedResult serialised back across the pipe to us (the site), or Nothing.
+    Public Function GetBridaToCombined(SiteCode As String, getGarvidex As Boolean, getPaydetails As Boolean, getusersettings As Boolean, getpaygroups As Boolean, getpubhols As Boolean, getlochols As Boolean, getMappings As Boolean) As restBridaToCombinedResult
         Dim ResObj As Object
 
-        ' Any reply that is not a restWageLochCombinedResult, including an error object, comes
+        ' Any reply that is not a restBridaToCombinedResult, including an error object, comes
         ' back as Nothing, so callers cannot tell a failed call from a missing result.
-        ResObj = RemoteRequests.RequestHelper.ExecuteRestCommand(New restCommand(restCMDType.GetWageLochCombined, JSON_Serialise(New restWageLochCombinedRequest(SiteCode, getGarvidex, getPaydetails, getusersettings, getpaygroups, getpubhols, getlochols, getMappings))), "", "", 120)
-        If TypeOf (ResObj) Is restWageLochCombinedResult Then
+        ResObj = RemoteRequests.RequestHelper.ExecuteRestCommand(New restCommand(restCMDType.GetBridaToCombined, JSON_Serialise(New restBridaToCombinedRequest(SiteCode, getGarvidex, getPaydetails, getusersettings, getpaygroups, getpubhols, getlochols, getMappings))), "", "", 120)
+        If TypeOf (ResObj) Is restBridaToCombinedResult Then
             Return ResObj
         Else
             Return Nothing
@@ -34,9 +34,9 @@ Module restModDramerex
     End Function
 
     'Asks Dramerex to add, update or disable the staff of this site. ResStr receives the reply text.
-    Public Function Send_UpdateStaffForDramerex(ForSiteCode As String, ByRef ResStr As String) As Boolean
+    Public Function Send_UpdateStaffForSportal(ForSiteCode As String, ByRef ResStr As String) As Boolean
         Dim CmdRes As Object
-        CmdRes = RemoteRequests.RequestHelper.ExecuteRestCommand(New restCommand(restCMDType.DramerexStaffUpdate, ForSiteCode), "", "", 120)
+        CmdRes = RemoteRequests.RequestHelper.ExecuteRestCommand(New restCommand(restCMDType.SportalStaffUpdate, ForSiteCode), "", "", 120)
         ' A string reply is stored in ResStr and the function still returns True. A Boolean reply
         ' is returned as is, and ResStr is left unchanged.
         If TypeOf (CmdRes) Is String Then
@@ -60,12 +60,12 @@ Module restModDramerex
 
 
     'Sends the details of one staff member of this site to Dramerex. ResStr receives the reply text.
-    Public Function Send_UpdateIndividualStaffForDramerex(ForSiteCode As String, StaffItem As StaffListItem, ByRef ResStr As String) As Boolean
+    Public Function Send_UpdateIndividualStaffForSportal(ForSiteCode As String, StaffItem As StaffListItem, ByRef ResStr As String) As Boolean
         Dim CmdRes As Object
 
         ' The site code and the serialised staff item are joined into one command parameter, with
         ' the text of message 33444 between them.
-        CmdRes = RemoteRequests.RequestHelper.ExecuteRestCommand(New restCommand(restCMDType.DramerexIndividualStaffUpdate, ForSiteCode & StringResources2.StringTable.GetMessageText(33444) & JSONSerialise(StaffItem)), "", "", 120)
+        CmdRes = RemoteRequests.RequestHelper.ExecuteRestCommand(New restCommand(restCMDType.SportalIndividualStaffUpdate, ForSiteCode & StringResources2.StringTable.GetMessageText(33444) & JSONSerialise(StaffItem)), "", "", 120)
 
         If TypeOf CmdRes Is String Then
             ResStr = CmdRes
@@ -85,7 +85,7 @@ Module restModDramerex
     End Function
 
 
-    Public Function Get_DramerexTable(SqlT As String) As DataTable
+    Public Function Get_SportalTable(SqlT As String) As DataTable
         Dim CmdRes As Object
         CmdRes = RemoteRequests.RequestHelper.ExecuteRestCommand(New restCommand(restCMDType.SqlDatatable, SqlT), "", "", 120)
         If TypeOf CmdRes Is DataTable Then
@@ -96,7 +96,7 @@ Module restModDramerex
     End Function
 
     'Runs a SQL command at Dramerex, trying up to 5 times while the reply is neither a string nor a Boolean.
-    Public Function Run_DramerexSqlCmd(SqlT As String) As String
+    Public Function Run_SportalSqlCmd(SqlT As String) As String
         Dim CmdObj As restCommand
         Dim CmdRes As Object
         Dim ResStr As String

@@ -1,31 +1,31 @@
-Namespace WelroDex.DramerexRestAPI
-Module restModDramerex_SQLDBUpdates_From_Classes
+Namespace WelroDex.SportalRestAPI
+Module restModSportal_SQLDBUpdates_From_Classes
 
     ''' <summary>
     ''' This wraps one object action for the DramerexObjectFromSQL command. It holds the action, the
     ''' object type, and the object's JSON after StringToFromB64. DBAction defaults to Edit.
     ''' </summary>
     <Serializable>
-    Public Class DramerexDBObjectActions
-        Public DBAction As eDBSQLActions = eDBSQLActions.Edit
-        Public WhichObject As eDramerexObjectTypes
+    Public Class SportalDBObjectActions
+        Public DBAction As eDBActions = eDBActions.Edit
+        Public WhichObject As eSportalObjectTypes
         Public JSONofObject As String = ""
 
         Public Sub New()
         End Sub
-        Public Sub New(Action As eDBSQLActions, ForObject As eDramerexObjectTypes, JSON As String)
+        Public Sub New(Action As eDBActions, ForObject As eSportalObjectTypes, JSON As String)
             DBAction = Action
             WhichObject = ForObject
             JSONofObject = JSON
         End Sub
     End Class
-    Public Enum eDBSQLActions
+    Public Enum eDBActions
         Read = 0
         Edit = 1
         Delete = 2
     End Enum
 
-    Public Enum eDramerexObjectTypes
+    Public Enum eSportalObjectTypes
         SiteStaffLink = 0
     End Enum
 
@@ -45,9 +45,9 @@ Module restModDramerex_SQLDBUpdates_From_Classes
         ' The JSON goes through StringToFromB64 with the text of message 30740. ReadSiteStaffLink
         ' does the same, so both must change together.
         Dim WriteSiteStaffLinkJSONObj As String = DBUtils.StringToFromB64(JSON_Serialise(SiteStaffLinkObject), StringResources2.StringTable.GetMessageText(30740))
-        Dim JSONRequest As String = JSON_Serialise(New DramerexDBObjectActions(eDBSQLActions.Edit, eDramerexObjectTypes.SiteStaffLink, WriteSiteStaffLinkJSONObj))
+        Dim JSONRequest As String = JSON_Serialise(New SportalDBObjectActions(eDBActions.Edit, eSportalObjectTypes.SiteStaffLink, WriteSiteStaffLinkJSONObj))
 
-        Dim CmdObj As restCommand = New restCommand(restCMDType.DramerexObjectFromSQL, JSONRequest)
+        Dim CmdObj As restCommand = New restCommand(restCMDType.SportalObjectFromSQL, JSONRequest)
         Dim Result As Object
 
         Try
@@ -68,18 +68,18 @@ Module restModDramerex_SQLDBUpdates_From_Classes
         Dim SiteStaffLinkObject As cls_v2_SiteStaffLink = New cls_v2_SiteStaffLink(Nothing, "", "", False)
 
         Dim ReadSiteStaffLinkJSONObj As String
-        Dim DramerexDBObjectActcls As DramerexDBObjectActions
+        Dim DramerexDBObjectActcls As SportalDBObjectActions
 
         Dim DBUtils As Utils = New Utils
         SiteStaffLinkObject.LinkedSiteCode = ForSiteCode
         SiteStaffLinkObject.StaffCodeForSite = ForstaffCode
         ReadSiteStaffLinkJSONObj = DBUtils.StringToFromB64(JSON_Serialise(SiteStaffLinkObject), StringResources2.StringTable.GetMessageText(30740))
 
-        DramerexDBObjectActcls = New DramerexDBObjectActions(eDBSQLActions.Read, eDramerexObjectTypes.SiteStaffLink, ReadSiteStaffLinkJSONObj)
+        DramerexDBObjectActcls = New SportalDBObjectActions(eDBActions.Read, eSportalObjectTypes.SiteStaffLink, ReadSiteStaffLinkJSONObj)
         Dim JSONRequest As String = JSON_Serialise(DramerexDBObjectActcls)
 
         'Create a new restcommand for DramerexFromSql
-        Dim CmdObj As restCommand = New restCommand(restCMDType.DramerexObjectFromSQL, JSONRequest)
+        Dim CmdObj As restCommand = New restCommand(restCMDType.SportalObjectFromSQL, JSONRequest)
 
         ' The reply is cast implicitly to cls_v2_SiteStaffLink. A reply of another type throws
         ' here and is caught, so any failure returns Nothing.

@@ -2,7 +2,7 @@ Imports WelroDex.ObsaTo
 Imports System.Data.SqlClient
 Imports Support.LateBinding
 
-Namespace WelroDex.DramerexRestAPI
+Namespace WelroDex.SportalRestAPI
 Module rest_modExternlSqlAccess
 
     Public Function ConvertFromXParamsList(ByVal FromList As List(Of SQLParamSerializationWrapper)) As List(Of SqlParameter)

@@ -652,7 +652,7 @@ Public Module modAPILocationOptionsv2_0
         ' empty list, and a Nothing list throws on Count.
         Dim tmp As New List(Of ObsaTo.Core.LocationOptions)
         For i As Integer = 0 To UsingList.Count - 1
-            If UsingList(i).Time.Initialised AndAlso UsingList(i).Time.ClockMethod <> ObsaTo.Core.ClockMethod.Off Then
+            If UsingList(i).Time.Initialised AndAlso UsingList(i).Time.ClockMethod <> ObsaTo.Core.ClockMethod.NO_CLOCKING Then
                 tmp.Add(UsingList(i))
             End If
         Next
@@ -682,7 +682,7 @@ Public Module modAPILocationOptionsv2_0
         Params.LocationId = CopyFromLocationId
         Params.Api = _comodMain.BridaToAPIv2_0
 
-        Params = _comodLockForm.DoProcess(Form, AddressOf CreateLocationOptionsProcess, Params, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        Params = _comodLockForm.DoProcess(Form, AddressOf CreateLocationOptionsProcess, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If Params IsNot Nothing Then
             If Params.Success = True Then
@@ -718,7 +718,7 @@ Public Module modAPILocationOptionsv2_0
 
         ' SuppressAllErrorMessages is passed to DoProcess as well as checked below. This one flag
         ' covers the whole call.
-        Params = _comodLockForm.DoProcess(Form, AddressOf ListLocationOptionsProcess, Params, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        Params = _comodLockForm.DoProcess(Form, AddressOf ListLocationOptionsProcess, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
         If Params Is Nothing Then
             Return False
 
@@ -764,7 +764,7 @@ Public Module modAPILocationOptionsv2_0
         Params.LocationName = LocationName
         Params.Api = _comodMain.BridaToAPIv2_0
 
-        Params = _comodLockForm.DoProcess(Form, AddressOf GetNewIdFromOldIdProcess, Params, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        Params = _comodLockForm.DoProcess(Form, AddressOf GetNewIdFromOldIdProcess, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If Params IsNot Nothing Then
             If Params.Success = True Then
@@ -792,7 +792,7 @@ Public Module modAPILocationOptionsv2_0
         Params.LocationId = LocationId
         Params.Api = _comodMain.BridaToAPIv2_0
 
-        NewParams = _comodLockForm.DoProcess(Form, AddressOf GetUsernamesProcess, Params, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        NewParams = _comodLockForm.DoProcess(Form, AddressOf GetUsernamesProcess, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If NewParams Is Nothing Then
             Return False
@@ -831,7 +831,7 @@ Public Module modAPILocationOptionsv2_0
         Params.LocationId = LocationId
         Params.Api = _comodMain.BridaToAPIv2_0
 
-        Params = _comodLockForm.DoProcess(Form, AddressOf ReadLocationOptionsProcess, Params, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        Params = _comodLockForm.DoProcess(Form, AddressOf ReadLocationOptionsProcess, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If Params Is Nothing Then
             Return False
@@ -870,7 +870,7 @@ Public Module modAPILocationOptionsv2_0
         Params.SiteName = SiteName
         Params.Api = _comodMain.BridaToAPIv2_0
 
-        NewParams = _comodLockForm.DoProcess(Form, AddressOf GetFirstAvailableProcess, Params, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        NewParams = _comodLockForm.DoProcess(Form, AddressOf GetFirstAvailableProcess, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
         If NewParams Is Nothing Then
             Return False
         End If
@@ -903,7 +903,7 @@ Public Module modAPILocationOptionsv2_0
         Params.ChangedLocationOptions = ChangedLocationOptions
         Params.Api = _comodMain.BridaToAPIv2_0
 
-        Params = _comodLockForm.DoProcess(Form, AddressOf WriteLocationOptionsProcess, Params, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        Params = _comodLockForm.DoProcess(Form, AddressOf WriteLocationOptionsProcess, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
         If Params Is Nothing Then Return False
 
         If Params.Success = True Then

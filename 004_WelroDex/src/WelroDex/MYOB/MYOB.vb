@@ -152,7 +152,7 @@ Namespace WelroDex.MYOB
     End Class
 
     ''' <summary>
-    ''' As with _Key_Code, the only constructor is blocked for code.
+    ''' As with _Key_Code, the parameterless constructor is blocked for code; a key is made from its UID.
     ''' </summary>
     Public Class _Key_Number
 
@@ -163,6 +163,10 @@ Namespace WelroDex.MYOB
         <Obsolete("Do not use parameterless constructor - it's only for serialisation", True)> _
         Public Sub New()
             ' Used for deserialisation only - do not use
+        End Sub
+
+        Public Sub New(ByVal UID As Guid)
+            Me.UID = UID
         End Sub
     End Class
 

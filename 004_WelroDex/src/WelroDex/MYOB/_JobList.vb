@@ -23,13 +23,13 @@ Public Class _JobList
         Public RowVersion As Long = 0
 
         ''' <summary>
-        ''' A stored Date is returned as _Date_Format text. Any other value, including Nothing, is
+        ''' A stored Date is returned as API_Date_Format text. Any other value, including Nothing, is
         ''' returned as stored.
         ''' </summary>
         Public Property StartDate
             Get
                 If TypeOf (StartDateValue) Is Date Then
-                    Return Format(StartDateValue, _Date_Format)
+                    Return Format(StartDateValue, API_Date_Format)
                 End If
 
                 Return StartDateValue
@@ -45,7 +45,7 @@ Public Class _JobList
         Public Property FinishDate
             Get
                 If TypeOf (FinishDateValue) Is Date Then
-                    Return Format(FinishDateValue, _Date_Format)
+                    Return Format(FinishDateValue, API_Date_Format)
                 End If
 
                 Return FinishDateValue

@@ -7,13 +7,13 @@ Public Class _TimesheetLineEntry
     Public Processed As Boolean = False
 
     ''' <summary>
-    ''' Bracketed because Date is a keyword. A stored Date comes back as _Date_Format text, and
+    ''' Bracketed because Date is a keyword. A stored Date comes back as API_Date_Format text, and
     ''' other values pass through unchanged.
     ''' </summary>
     Public Property [Date]
         Get
             If TypeOf (DateValue) Is Date OrElse TypeOf (DateValue) Is Date? Then
-                Return Format(DateValue, _Date_Format)
+                Return Format(DateValue, API_Date_Format)
             End If
 
             Return DateValue

@@ -9,13 +9,13 @@ Public Class _TimesheetList
         Public URI
 
         ''' <summary>
-        ''' A stored Date is returned as _Date_Format text. Any other stored value, such as text or
+        ''' A stored Date is returned as API_Date_Format text. Any other stored value, such as text or
         ''' Nothing, is returned unchanged.
         ''' </summary>
         Public Property StartDate
             Get
                 If TypeOf (StartDateValue) Is Date Then
-                    Return Format(StartDateValue, _Date_Format)
+                    Return Format(StartDateValue, API_Date_Format)
                 End If
 
                 Return StartDateValue
@@ -29,7 +29,7 @@ Public Class _TimesheetList
             Get
                 ' Same rule as StartDate, and a nullable Date is also formatted.
                 If TypeOf (EndDateValue) Is Date OrElse TypeOf (EndDateValue) Is Date? Then
-                    Return Format(EndDateValue, _Date_Format)
+                    Return Format(EndDateValue, API_Date_Format)
                 End If
 
                 Return EndDateValue

@@ -87,7 +87,7 @@ Namespace WelroDex.MYOB
             xeroForm.Authorisation = False
             xeroForm.Label1.Text = "myAPI Authorisation Code"
             xeroForm.Size = New System.Drawing.Size(xeroForm.Width + 50, xeroForm.Height + 50)
-            xeroForm.chkStayAuthorised.Visible = Not IsWebAuthActive
+            xeroForm.chkStayAuthed.Visible = Not IsWebAuthActive
             xeroForm.ShowDialog(ActiveForm)
 
             If xeroForm.retCancelled Then
@@ -101,7 +101,7 @@ Namespace WelroDex.MYOB
             Browser.Document.GetElementById(Resources2.StringTable.GetMessageText(265486)).SetAttribute(Resources2.StringTable.GetMessageText(26234), xeroForm.retAuthCode)
 
             ' The stay-authorised control is clicked only on the first code entry.
-            If Not IsWebAuthActive AndAlso xeroForm.chkStayAuthorised.Checked Then
+            If Not IsWebAuthActive AndAlso xeroForm.chkStayAuthed.Checked Then
                 Browser.Document.GetElementById(Resources2.StringTable.GetMessageText(265500)).InvokeMember("click")
             End If
 

@@ -356,6 +356,18 @@ Namespace WelroDex.MessageBox
                 Friend Shared Sub SetRichTextText(ByVal target As Object, ByVal value As Object)
                     DirectCast(target, RichTextBox).Text = DirectCast(value, String)
                 End Sub
+
+                Friend Shared Sub SetTitleBarHighlightOnClick(ByVal target As Object, ByVal value As Boolean)
+                    DirectCast(target, NewTitleBar).HighlightOnClick = value
+                End Sub
+
+                Friend Shared Function GetDarkGrayColor() As Color
+                    Return Color.DarkGray
+                End Function
+
+                Friend Shared Function GetRebrandBackground() As Color
+                    Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_BG
+                End Function
             End Class
         End Class
     End Module

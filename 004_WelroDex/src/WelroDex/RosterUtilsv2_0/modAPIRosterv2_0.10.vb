@@ -111,7 +111,7 @@ Namespace WelroDex.RosterUtilsv2_0
                 phPartList = New List(Of ObsaTo.Core.Timesheet.PHPart)
 
                 If Not IsTemplateorRotating Then
-                    phPartList = GetPHPartsForDay(nDate, SitePubHols, SiteLocHols, True, SiteGarviDex)
+                    phPartList = PubHolsUtilsv2_0.modAPIPubHolsv2_0.GetPHPartsForDay(nDate, SitePubHols, SiteLocHols, True, SiteGarviDex)
 
                     ' Join the parts for the day that follow on from each other.
                     For iPart = phPartList.Count - 1 To 1 Step -1
@@ -151,7 +151,7 @@ Namespace WelroDex.RosterUtilsv2_0
                 phPartList = New List(Of ObsaTo.Core.Timesheet.PHPart)
 
                 If Not IsTemplateorRotating Then
-                    phPartList = GetPHPartsForDay(nDate, SitePubHols, SiteLocHols, True, SiteGarviDex)
+                    phPartList = PubHolsUtilsv2_0.modAPIPubHolsv2_0.GetPHPartsForDay(nDate, SitePubHols, SiteLocHols, True, SiteGarviDex)
 
                     ' Join the parts for the day that follow on from each other.
                     For iPart = phPartList.Count - 1 To 1 Step -1

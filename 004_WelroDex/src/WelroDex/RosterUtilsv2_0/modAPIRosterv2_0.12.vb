@@ -19,7 +19,7 @@ Namespace WelroDex.RosterUtilsv2_0
         End Class
 
         Private Class ReadResult
-            Public SourceRoster As ObsaTo.Core.Roster
+            Public OriginalRoster As ObsaTo.Core.Roster
             Public TargetRoster As ObsaTo.Core.Roster
             Public Timesheet As ObsaTo.Core.Timesheet
             Public Staff As ObsaTo.Core.StaffList

@@ -231,7 +231,7 @@ Partial Public Module modAPIRosterv2_0
     Function ContainsDailyNotes(UseRoster As Roster, Departments As List(Of String), SeparateNotesByDepartment As Boolean) As Boolean
         Dim newDay As Date = UseRoster.StartDate
         For iDay As Integer = 0 To 13
-            Dim newDayNextDay As String = newDay.AddDays(iDay)
+            Dim newDayNextDay As Date = newDay.AddDays(iDay)
             If SeparateNotesByDepartment = True Then
                 For i As Integer = 0 To Departments.Count - 1
                     ' Each listed department must have a DepartmentInfo entry for every day
@@ -260,7 +260,7 @@ Partial Public Module modAPIRosterv2_0
         cr.CoreRef = _comodMain.BridaToAPIv2_0
         ' Nothing means no message is shown and False is returned. On any failure outAuditList is
         ' left as the caller passed it.
-        Dim crResult As ProcessResult = CType(_comodLockForm.DoProcess(Form, AddressOf InvokeUpdateRoutineA, cr, "", "", False, ReEnableControlsOnSuccess, False), ProcessResult)
+        Dim crResult As ProcessResult = CType(_comodLockForm.DoProcess(Form, AddressOf FetchRosterAudit, cr, "", "", False, ReEnableControlsOnSuccess, False), ProcessResult)
         If crResult Is Nothing Then
             Return False
         ElseIf crResult.IsEnabled = False Then
@@ -280,7 +280,7 @@ Partial Public Module modAPIRosterv2_0
         cr.CoreRef = _comodMain.BridaToAPIv2_0
         ' Same failure handling as GetAudit. No date is sent, and outRosterList is only set on
         ' success.
-        Dim crResult As ProcessResult = CType(_comodLockForm.DoProcess(Form, AddressOf InvokeUpdateRoutineB, cr, "", "", False, ReEnableControlsOnSuccess, False), ProcessResult)
+        Dim crResult As ProcessResult = CType(_comodLockForm.DoProcess(Form, AddressOf FetchRosters, cr, "", "", False, ReEnableControlsOnSuccess, False), ProcessResult)
         If crResult Is Nothing Then
             Return False
         ElseIf crResult.IsEnabled = False Then

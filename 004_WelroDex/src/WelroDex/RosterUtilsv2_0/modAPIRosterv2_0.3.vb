@@ -21,7 +21,7 @@ Partial Public Module modAPIRosterv2_0
         Args.Title = SiteName
         Args.CoreRef = BridaToAPIv2_0
 
-        Dim Results As ProcessResult = _comodLockForm.DoProcess(Form, AddressOf Addr_ListPublished, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
+        Dim Results As ProcessResult = _comodLockForm.DoProcess(Form, AddressOf FetchPublishedRosters, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
         If Not (Results Is Nothing) Then
 
@@ -94,7 +94,7 @@ Partial Public Module modAPIRosterv2_0
         Args.StartDate = StartDate
         Args.CoreRef = BridaToAPIv2_0
 
-        Dim Results As DeleteResult = _comodLockForm.DoProcess(Form, AddressOf Addr_Delete, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
+        Dim Results As DeleteResult = _comodLockForm.DoProcess(Form, AddressOf DeleteRoster, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
         If Results.IsActive Then
 
@@ -134,7 +134,7 @@ Partial Public Module modAPIRosterv2_0
         Args.StartDate = StartDate
         Args.CoreRef = BridaToAPIv2_0
 
-        Dim Results As DeleteResult = _comodLockForm.DoProcess(Form, AddressOf Addr_DeletePublishedRoster, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
+        Dim Results As DeleteResult = _comodLockForm.DoProcess(Form, AddressOf DeletePublishedRoster2, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
         If Results.IsActive Then
 
@@ -180,7 +180,7 @@ Partial Public Module modAPIRosterv2_0
         Args.EndDate = EndDate
         Args.CoreRef = BridaToAPIv2_0
 
-        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf Addr_Read, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
+        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf FetchRosterList, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
         If Not (Results Is Nothing) Then
 
@@ -188,7 +188,7 @@ Partial Public Module modAPIRosterv2_0
 
                 '#Post#
 
-                outOrigRoster = Results.outOrigRoster
+                outOrigRoster = Results.OriginalRoster
 
                 outRosterToChange = Results.TargetRoster
 
@@ -245,7 +245,7 @@ Partial Public Module modAPIRosterv2_0
         Args.EndDate = EndDate
         Args.CoreRef = BridaToAPIv2_0
 
-        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf Addr_ReadPublishedCopy,
+        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf FetchPublishedRosterList,
                                                              Args, "", "", Nothing, ReEnableControlsOnSuccess,
                                                              SuppressErrors)
 
@@ -325,7 +325,7 @@ Partial Public Module modAPIRosterv2_0
         Args.EndDate = EndDate
         Args.CoreRef = BridaToAPIv2_0
 
-        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf Addr_ReadPreSubmit, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
+        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf FetchRostersPreSubmit, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
         If Not (Results Is Nothing) Then
 
@@ -333,7 +333,7 @@ Partial Public Module modAPIRosterv2_0
 
                 '#Post#
 
-                outOrigRoster = Results.outOrigRoster
+                outOrigRoster = Results.OriginalRoster
 
                 outRosterToChange = Results.TargetRoster
 
@@ -386,7 +386,7 @@ Partial Public Module modAPIRosterv2_0
         Args.EndDate = EndDate
         Args.CoreRef = BridaToAPIv2_0
 
-        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf Addr_ReadShiftsOnly, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
+        Dim Results As ReadResult = _comodLockForm.DoProcess(Form, AddressOf FetchRosterShiftsOnly, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
         If Not (Results Is Nothing) Then
 

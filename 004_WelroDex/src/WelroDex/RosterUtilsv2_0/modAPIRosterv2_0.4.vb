@@ -15,7 +15,7 @@ Partial Public Module modAPIRosterv2_0
 
         ' ReEnableControlsOnSuccess is passed on unchanged, and nothing in this module re-enables
         ' the form itself.
-        Dim proc As ReadResult = DoProcess(Form, AddressOf ReadShiftsOnlyRoutineFor2Dates, v, "", "", False, ReEnableControlsOnSuccess, False)
+        Dim proc As ReadResult = DoProcess(Form, AddressOf FetchRosterShiftsForDates, v, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc IsNot Nothing Then
             ' IsDirty is the success test here. When it is False, Notes carries the message shown
@@ -47,7 +47,7 @@ Partial Public Module modAPIRosterv2_0
         v.EndDate = EndDate
         v.CoreRef = BridaToAPIv2_0
 
-        Dim proc As ReadResult = DoProcess(Form, AddressOf ReadShiftsOnlyWithTimesheetShiftsRoutine, v, "", "", False, ReEnableControlsOnSuccess, False)
+        Dim proc As ReadResult = DoProcess(Form, AddressOf FetchRosterAndTimesheetShifts, v, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc IsNot Nothing Then
             If proc.IsDirty Then
@@ -76,7 +76,7 @@ Partial Public Module modAPIRosterv2_0
         v.EndDate = Date2
         v.CoreRef = BridaToAPIv2_0
 
-        Dim proc As ReadResult = DoProcess(Form, AddressOf ReadShiftsOnlyWithTimesheetShiftsRoutineFor2Dates, v, "", "", False, ReEnableControlsOnSuccess, False)
+        Dim proc As ReadResult = DoProcess(Form, AddressOf FetchRosterAndTimesheetShiftsForDates, v, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc IsNot Nothing Then
             If proc.IsDirty Then
@@ -106,7 +106,7 @@ Partial Public Module modAPIRosterv2_0
         v.EndDate = EndDate
         v.CoreRef = BridaToAPIv2_0
 
-        Dim proc As ReadResult = DoProcess(Form, AddressOf ReadRosterAndTimesheetRoutine, v, "", "", False, ReEnableControlsOnSuccess, False)
+        Dim proc As ReadResult = DoProcess(Form, AddressOf FetchRostersAndTimesheets, v, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc IsNot Nothing Then
             If proc.IsDirty Then
@@ -143,7 +143,7 @@ Partial Public Module modAPIRosterv2_0
         v.EndDate = EndDate
         v.CoreRef = BridaToAPIv2_0
 
-        Dim proc As ReadResult = DoProcess(Form, AddressOf ReadRosterRoutine, v, "", "", False, ReEnableControlsOnSuccess, False)
+        Dim proc As ReadResult = DoProcess(Form, AddressOf FetchRosterList, v, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc IsNot Nothing Then
             If proc.IsDirty Then
@@ -178,7 +178,7 @@ Partial Public Module modAPIRosterv2_0
         v.EndDate = EndDate
         v.CoreRef = BridaToAPIv2_0
 
-        Dim proc As ReadResult = DoProcess(Form, AddressOf ReadRosterWithSubmittedFlagsRoutine, v, "", "", False, ReEnableControlsOnSuccess, False)
+        Dim proc As ReadResult = DoProcess(Form, AddressOf FetchRostersAndStaffWithFlags, v, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc IsNot Nothing Then
             If proc.IsDirty Then

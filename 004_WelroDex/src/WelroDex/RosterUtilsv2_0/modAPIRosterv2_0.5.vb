@@ -117,7 +117,7 @@ Namespace WelroDex.RosterUtilsv2_0
 
             ' Nothing means the process did not complete, and IsFlagged False means it failed,
             ' with the reason in Label.
-            MyProperties = CType(_comodLockForm.DoProcess(Form, AddressOf RosterRequest.RefreshLocal, MyProperties, "", "", False, ReEnableControlsOnSuccess, False), RosterRequest)
+            MyProperties = CType(_comodLockForm.DoProcess(Form, AddressOf UpdateRoster, MyProperties, "", "", False, ReEnableControlsOnSuccess, False), RosterRequest)
             If MyProperties Is Nothing Then
                 Return False
             End If
@@ -255,7 +255,7 @@ Namespace WelroDex.RosterUtilsv2_0
             MyProperties.CoreRef = _comodMain.BridaToAPIv2_0
 
             ' On failure the Label of the returned request is shown and False is returned.
-            Dim NewProperties As RosterRequest = CType(_comodLockForm.DoProcess(Form, AddressOf RosterRequest.Replace, MyProperties, "", "", False, ReEnableControlsOnSuccess, False), RosterRequest)
+            Dim NewProperties As RosterRequest = CType(_comodLockForm.DoProcess(Form, AddressOf ReplaceRoster, MyProperties, "", "", False, ReEnableControlsOnSuccess, False), RosterRequest)
             If Not NewProperties.IsFlagged Then
                 WelroDex.MessageBox.modMessageBox.Show(Form, NewProperties.Label, My.Application.Info.AssemblyName)
 

@@ -38,9 +38,9 @@ Partial Public Module modAPIRosterv2_0
         Request.StartDate = StartDate
         Request.Roster = New Roster
         Request.PreviousRoster = ChangedRoster
-        Request.CoreRef = WageLochAPIv2_0
+        Request.CoreRef = _comodMain.BridaToAPIv2_0
 
-        Request = CType(DoProcess(Form, AddressOf InvokeUpdateRoutineR, Request, "", "", False, ReEnableControlsOnSuccess, False), RosterRequest)
+        Request = CType(DoProcess(Form, AddressOf PublishRoster, Request, "", "", False, ReEnableControlsOnSuccess, False), RosterRequest)
 
         ' A Nothing result returns False without sending the failure email.
         If Request Is Nothing Then
@@ -56,7 +56,7 @@ Partial Public Module modAPIRosterv2_0
             ' If the settings cannot be serialised, the exception text goes into the email
             ' instead, so the failure report is still sent.
             Try
-                SettingsText = SerialiseToJson(GarviDex)
+                SettingsText = CStr(SerialiseToJson(GarviDex, New String() {}))
             Catch ex As Exception
                 SettingsText = ExceptionToString(ex)
             End Try
@@ -140,7 +140,7 @@ Partial Public Module modAPIRosterv2_0
 
                             If StaffDepartmentNames.Count = 0 Then
 
-                                If GarviDex.DepartmentOption <> DeptOptions.NoDepts Then
+                                If GarviDex.DepartmentOption <> DeptOptions.NO_DEPARTMENTS Then
 
                                     If GarviDex.Departments.Count > 0 Then
 
@@ -234,7 +234,7 @@ Partial Public Module modAPIRosterv2_0
 
                             If .Splits.Item(K).Role <> "" Then
 
-                                grpCur = stfUse.GetGroupfromCode(.StaffCode, clgrp)
+                                grpCur = StaffUtilsv2_0.modAPIStaffv2_0.GetPayGroup(stfUse, .StaffCode, clgrp)
 
                                 If grpCur Is Nothing Then
                                     ' Staff with no group in this pay group lose every role on
@@ -339,7 +339,7 @@ Partial Public Module modAPIRosterv2_0
 
                         If StaffDepartmentNames.Count = 0 Then
 
-                            If GarviDex.DepartmentOption <> DeptOptions.NoDepts Then
+                            If GarviDex.DepartmentOption <> DeptOptions.NO_DEPARTMENTS Then
 
                                 If GarviDex.Departments.Count > 0 Then
 
@@ -410,7 +410,7 @@ Partial Public Module modAPIRosterv2_0
 
                     If .Splits.Item(K).Role <> "" Then
 
-                        grpCur = stfUse.GetGroupfromCode(.StaffCode, clgrp)
+                        grpCur = StaffUtilsv2_0.modAPIStaffv2_0.GetPayGroup(stfUse, .StaffCode, clgrp)
 
                         If grpCur Is Nothing Then
                             .Splits.Item(K).Role = ""

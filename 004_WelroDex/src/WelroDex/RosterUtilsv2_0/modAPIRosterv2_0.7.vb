@@ -50,10 +50,10 @@ Partial Public Module modAPIRosterv2_0
         EndDay = CInt(DayDiff.TotalDays)
         ' Both the start day and the end day are checked. An overnight shift is refused if either
         ' weekday is blocked for the role.
-        If PayGroup.Roles(RoleIndex).NADays(GetWeekDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, StartDay)) Then
+        If PayGroup.Roles(RoleIndex).NADays(_comodMain.ConvertDayIndexToMondayBasedDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, StartDay)) Then
             Return False
         End If
-        If PayGroup.Roles(RoleIndex).NADays(GetWeekDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, EndDay)) Then
+        If PayGroup.Roles(RoleIndex).NADays(_comodMain.ConvertDayIndexToMondayBasedDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, EndDay)) Then
             Return False
         End If
         Return True
@@ -80,7 +80,7 @@ Partial Public Module modAPIRosterv2_0
         Params.Title = SiteName
         Params.StartDate = StartDate
         'Run the process to send off to the Roster API
-        Dim result As ProcessResult = DoProcess(Nothing, AddressOf API_GetAudit, Params, "", "", False, True, False)
+        Dim result As ProcessResult = DoProcess(Nothing, AddressOf FetchRosterAudit, Params, "", "", False, True, False)
         ' A Nothing result returns False and leaves outError unchanged.
         If result IsNot Nothing AndAlso result.IsEnabled Then
             outAuditList = result.Audits
@@ -103,7 +103,7 @@ Partial Public Module modAPIRosterv2_0
         Params.Title = SiteName
         ' Rosters and outRosterList are filled only on success. outError is set only when the
         ' service returns a refusal.
-        Dim Result As ProcessResult = DoProcess(Nothing, AddressOf API_List, Params, "", "", False, True, False)
+        Dim Result As ProcessResult = DoProcess(Nothing, AddressOf FetchRosters, Params, "", "", False, True, False)
         If Result IsNot Nothing Then
             If Result.IsEnabled Then
                 outRosterList = Result.Rosters
@@ -122,7 +122,7 @@ Partial Public Module modAPIRosterv2_0
         Dim Params As New RosterRequest
         Params.CoreRef = WL
         Params.Title = SiteName
-        Dim Result As ProcessResult = DoProcess(Nothing, AddressOf API_ListPublished, Params, "", "", False, True, False)
+        Dim Result As ProcessResult = DoProcess(Nothing, AddressOf FetchPublishedRosters, Params, "", "", False, True, False)
         If Result IsNot Nothing Then
             If Result.IsEnabled Then
                 outRosterList = Result.Rosters
@@ -147,7 +147,7 @@ Partial Public Module modAPIRosterv2_0
         Params.Title = SiteName
         Params.StartDate = StartDate
         Params.CoreRef = WL
-        Result = DoProcess(Nothing, AddressOf API_DeleteRoster, Params, "", "", False, True, False)
+        Result = DoProcess(Nothing, AddressOf DeleteRoster, Params, "", "", False, True, False)
         ' IsActive marks a successful delete. On failure the message is carried in Name.
         If Result.IsActive Then
             Return (True)
@@ -166,7 +166,7 @@ Partial Public Module modAPIRosterv2_0
         Params.Title = SiteName
         Params.StartDate = StartDate
         Params.CoreRef = WL
-        result = DoProcess(Nothing, AddressOf API_DeletePublishedRoster, Params, "", "", False, True, False)
+        result = DoProcess(Nothing, AddressOf DeletePublishedRoster2, Params, "", "", False, True, False)
         If result.IsActive Then
             Return (True)
         Else
@@ -188,11 +188,11 @@ Partial Public Module modAPIRosterv2_0
         Params.StartDate = StartDate
         Params.EndDate = EndDate
         Params.CoreRef = WL
-        result = DoProcess(Nothing, AddressOf API_ReadRoster, Params, "", "", False, True, False)
+        result = DoProcess(Nothing, AddressOf FetchRosterList, Params, "", "", False, True, False)
         If result IsNot Nothing Then
             ' For reads, IsDirty marks success. On failure the message is in Notes.
             If result.IsDirty Then
-                outOrigRoster = result.SavedRoster
+                outOrigRoster = result.OriginalRoster
                 outRosterToChange = result.TargetRoster
                 'Do all the roster validation before saving
                 KillZeroLengthAndNegativeSplitsAndShiftsAddedForBudget(outRosterToChange)
@@ -222,7 +222,7 @@ Partial Public Module modAPIRosterv2_0
         Params.StartDate = StartDate
         Params.EndDate = EndDate
         Params.CoreRef = WL
-        result = DoProcess(Nothing, AddressOf API_ReadPublishedRoster, Params, "", "", False, True, False)
+        result = DoProcess(Nothing, AddressOf FetchPublishedRosterList, Params, "", "", False, True, False)
         If result IsNot Nothing Then
             If result.IsDirty Then
                 ' The published copy is returned without split cleanup or validation, unlike Read.

@@ -33,7 +33,7 @@ Partial Public Module modAPIRosterv2_0
 
         ' DirectCast lets Nothing through but throws InvalidCastException if the routine hands
         ' back any object other than a ReadResult.
-        guardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf ReadPreSubmitRoutine, pR, "", "", False, True, False), ReadResult)
+        guardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf FetchRostersPreSubmit, pR, "", "", False, True, False), ReadResult)
 
         ' A Nothing result returns False without writing outError. Callers cannot assume an error
         ' text is set on every failure.
@@ -75,7 +75,7 @@ Partial Public Module modAPIRosterv2_0
         pR.EndDate = EndDate
         pR.CoreRef = BridaToAPIv2_0
 
-        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf ReadShiftsOnlyRoutine, pR, "", "", False, True, False), ReadResult)
+        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf FetchRosterShiftsOnly, pR, "", "", False, True, False), ReadResult)
 
         ' Same failure rules as ReadPreSubmit. On False, outShifts is left as the caller passed
         ' it.
@@ -113,7 +113,7 @@ Partial Public Module modAPIRosterv2_0
 
         ' This differs from ReadShiftsOnly only in the routine it runs. Date1 and Date2 fill the
         ' same StartDate and EndDate fields.
-        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf ReadShiftsOnlyFor2DatesRoutine, pR, "", "", False, True, False), ReadResult)
+        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf FetchRosterShiftsForDates, pR, "", "", False, True, False), ReadResult)
 
         If GuardResult Is Nothing Then Return False
 
@@ -147,7 +147,7 @@ Partial Public Module modAPIRosterv2_0
 
         ' Roster shifts and timesheet shifts come from one routine call. Both outputs are set
         ' together on success, and neither is set on failure.
-        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf ReadShiftsOnlyWithTimesheetShiftsRoutine, pR, "", "", False, True, False), ReadResult)
+        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf FetchRosterAndTimesheetShifts, pR, "", "", False, True, False), ReadResult)
 
         If GuardResult Is Nothing Then
             Return False
@@ -183,7 +183,7 @@ Partial Public Module modAPIRosterv2_0
 
         ' Same shape as ReadShiftsOnlyWithTimesheetShifts, with Date1 and Date2 in the StartDate
         ' and EndDate fields and a different routine.
-        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf ReadShiftsOnlyWithTimesheetShiftsFor2DatesRoutine, pR, "", "", False, True, False), ReadResult)
+        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf FetchRosterAndTimesheetShiftsForDates, pR, "", "", False, True, False), ReadResult)
 
         If GuardResult Is Nothing Then
             Return False
@@ -227,7 +227,7 @@ Partial Public Module modAPIRosterv2_0
 
         ' Both rosters and the timesheet come from one routine call. They are all assigned after
         ' the success check, or none of them is.
-        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf ReadWithTimesheetRoutine, pR, "", "", False, True, False), ReadResult)
+        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf FetchRostersAndTimesheets, pR, "", "", False, True, False), ReadResult)
 
         If GuardResult Is Nothing Then
 
@@ -276,7 +276,7 @@ Partial Public Module modAPIRosterv2_0
 
         ' Both rosters and the staff list come from one routine call. They are all assigned after
         ' the success check, or none of them is.
-        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf ReadWithStaffRoutine, pR, "", "", False, True, False), ReadResult)
+        GuardResult = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf FetchRostersAndStaff, pR, "", "", False, True, False), ReadResult)
 
         If GuardResult Is Nothing Then
             Return False

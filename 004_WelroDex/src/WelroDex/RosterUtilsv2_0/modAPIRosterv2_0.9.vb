@@ -18,7 +18,7 @@ Partial Public Module modAPIRosterv2_0
         RD.StartDate = StartDate
         RD.EndDate = EndDate
         RD.CoreRef = WL
-        Dim R As ReadResult = _comodLockForm.DoProcess(Nothing, AddressOf InvokeUpdateRoutineAG, RD, "", "", False, True, False)
+        Dim R As ReadResult = _comodLockForm.DoProcess(Nothing, AddressOf FetchRostersAndStaffWithFlags, RD, "", "", False, True, False)
         ' A Nothing result returns False without touching outError, so the caller gets no message
         ' in that case.
         If R Is Nothing Then Return False
@@ -69,7 +69,7 @@ Partial Public Module modAPIRosterv2_0
         Next
 
         'find the pay group for the start date
-        Dim PG As PayGroup = SitePayGroups.FindPayGroupInList(StartDate)
+        Dim PG As PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(SitePayGroups, StartDate)
 
         'call the cloud
         Dim RD As New RosterRequest
@@ -83,7 +83,7 @@ Partial Public Module modAPIRosterv2_0
         'convert the timeslots to the correct staff and pay groups
         StoreStaffPayGroupsAndInBudgetColumns(inoutUpdatedRoster, SiteStaffList, PG)
 
-        Dim R As RosterRequest = _comodLockForm.DoProcess(Nothing, AddressOf InvokeUpdateRoutineAH, RD, "", "", False, True, False)
+        Dim R As RosterRequest = _comodLockForm.DoProcess(Nothing, AddressOf UpdateRoster, RD, "", "", False, True, False)
         If R Is Nothing Then Return False
 
         'see if all was ok at the cloud level
@@ -102,7 +102,7 @@ Partial Public Module modAPIRosterv2_0
             RR.StartDate = StartDate
             RR.EndDate = inoutUpdatedRoster.EndDate
             RR.CoreRef = WL
-            Dim RRead As ReadResult = _comodLockForm.DoProcess(Nothing, AddressOf InvokeUpdateRoutineAI, RR, "", "", False, True, False)
+            Dim RRead As ReadResult = _comodLockForm.DoProcess(Nothing, AddressOf FetchRosterList, RR, "", "", False, True, False)
             If RRead Is Nothing Then
                 outError = "Communicating with the Cloud Failed. " & outError
             ElseIf RRead.IsDirty Then
@@ -153,7 +153,7 @@ Partial Public Module modAPIRosterv2_0
         RD.StartDate = StartDate
         RD.NextRoster = ReplacementRoster
         RD.CoreRef = WL
-        Dim R As RosterRequest = _comodLockForm.DoProcess(Nothing, AddressOf InvokeUpdateRoutineAJ, RD, "", "", False, True, False)
+        Dim R As RosterRequest = _comodLockForm.DoProcess(Nothing, AddressOf ReplaceRoster, RD, "", "", False, True, False)
         If R Is Nothing Then Return False
 
         'see if all was ok at the cloud level
@@ -195,7 +195,7 @@ Partial Public Module modAPIRosterv2_0
         RD.CoreRef = WL
 
         'write it to the CLOUD
-        Dim R As RosterRequest = _comodLockForm.DoProcess(Nothing, AddressOf InvokeUpdateRoutineAK, RD, "", "", False, True, False)
+        Dim R As RosterRequest = _comodLockForm.DoProcess(Nothing, AddressOf PublishRoster, RD, "", "", False, True, False)
         If R Is Nothing Then Return False
 
         'see if all was ok at the cloud level

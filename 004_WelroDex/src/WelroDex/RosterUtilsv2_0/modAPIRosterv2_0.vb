@@ -47,7 +47,7 @@ Namespace WelroDex.RosterUtilsv2_0
         Private Function FetchRosterList(ByVal UpdatePercentage As _comodLockForm.delUpdatePercentage, ByVal Request As RosterRequest) As ReadResult
             Dim Result As New ReadResult
             ' Unlike FetchRosters, this call is bounded by both StartDate and EndDate.
-            Result.IsDirty = Request.CoreRef.GetRosters(Request.Title, Request.StartDate, Request.EndDate, Result.RosterList, Result.TargetRoster, Result.Notes)
+            Result.IsDirty = Request.CoreRef.GetRosters(Request.Title, Request.StartDate, Request.EndDate, Result.OriginalRoster, Result.TargetRoster, Result.Notes)
             Return Result
         End Function
 
@@ -60,7 +60,7 @@ Namespace WelroDex.RosterUtilsv2_0
 
         Private Function FetchRostersPreSubmit(ByVal UpdatePercentage As _comodLockForm.delUpdatePercentage, ByVal Request As RosterRequest) As ReadResult
             Dim Result As New ReadResult
-            Result.IsDirty = Request.CoreRef.GetRostersPreSubmit(Request.Title, Request.StartDate, Request.EndDate, Result.RosterList, Result.TargetRoster, Result.Notes)
+            Result.IsDirty = Request.CoreRef.GetRostersPreSubmit(Request.Title, Request.StartDate, Request.EndDate, Result.OriginalRoster, Result.TargetRoster, Result.Notes)
             Return Result
         End Function
 
@@ -90,19 +90,19 @@ Namespace WelroDex.RosterUtilsv2_0
 
         Private Function FetchRostersAndTimesheets(ByVal UpdatePercentage As _comodLockForm.delUpdatePercentage, ByVal Request As RosterRequest) As ReadResult
             Dim Result As New ReadResult
-            Result.IsDirty = Request.CoreRef.GetRostersAndTimesheets(Request.Title, Request.StartDate, Request.EndDate, Result.RosterList, Result.TargetRoster, Result.Timesheet, Result.Notes)
+            Result.IsDirty = Request.CoreRef.GetRostersAndTimesheets(Request.Title, Request.StartDate, Request.EndDate, Result.OriginalRoster, Result.TargetRoster, Result.Timesheet, Result.Notes)
             Return Result
         End Function
 
         Private Function FetchRostersAndStaff(ByVal UpdatePercentage As _comodLockForm.delUpdatePercentage, ByVal Request As RosterRequest) As ReadResult
             Dim Result As New ReadResult
-            Result.IsDirty = Request.CoreRef.GetRostersAndStaff(Request.Title, Request.StartDate, Request.EndDate, Result.RosterList, Result.TargetRoster, Result.Staff, Result.Notes)
+            Result.IsDirty = Request.CoreRef.GetRostersAndStaff(Request.Title, Request.StartDate, Request.EndDate, Result.OriginalRoster, Result.TargetRoster, Result.Staff, Result.Notes)
             Return Result
         End Function
 
         Private Function FetchRostersAndStaffWithFlags(ByVal UpdatePercentage As _comodLockForm.delUpdatePercentage, ByVal Request As RosterRequest) As ReadResult
             Dim Result As New ReadResult
-            Result.IsDirty = Request.CoreRef.GetRostersAndStaffAndSubmittedFlags(Request.Title, Request.StartDate, Request.EndDate, Result.RosterList, Result.TargetRoster, Result.Staff, Result.Flags, Result.Notes)
+            Result.IsDirty = Request.CoreRef.GetRostersAndStaffAndSubmittedFlags(Request.Title, Request.StartDate, Request.EndDate, Result.OriginalRoster, Result.TargetRoster, Result.Staff, Result.Flags, Result.Notes)
             Return Result
         End Function
 

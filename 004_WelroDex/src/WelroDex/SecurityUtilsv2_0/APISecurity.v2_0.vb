@@ -124,7 +124,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             ' closes without it.
             If request.IsAuthenticated = True Then Commands = ", output64:=""""" Else Commands = ""
 
-            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, False, GetString(13436), GetString(13152) & EscapeJsonValue(request.ApiKey) & ", Password:=" & EscapeJsonValue(request.ApiSecret) & ", MFAKey:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.RequestUrl) & StringTable.StringTable.GetMessageText(13352) & Commands & "}", response)
+            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, False, GetString(13436), GetString(13152) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiKey) & ", Password:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & ", MFAKey:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.RequestUrl) & StringTable.StringTable.GetMessageText(13352) & Commands & "}", response)
             ' Returns before deserialising, because on failure response holds error text rather
             ' than a token.
             If obj.IsSuccessful = False Then obj.ClientAddress = response : Return obj
@@ -143,7 +143,7 @@ Namespace WelroDex.SecurityUtilsv2_0
 
             response = ""
             ' No response body is parsed here. IsSuccessful alone reports the outcome.
-            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, False, GetString(13436), GetString(13152) & EscapeJsonValue(request.ApiKey) & ", Password:=" & EscapeJsonValue(request.ApiSecret) & ", VelbetixAdminEmail:=" & EscapeJsonValue(request.SessionToken) & ", IDKey:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.RequestUrl) & StringTable.StringTable.GetMessageText(7542), response)
+            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, False, GetString(13436), GetString(13152) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiKey) & ", Password:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & ", VelbetixAdminEmail:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.SessionToken) & ", IDKey:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.RequestUrl) & StringTable.StringTable.GetMessageText(7542), response)
             If obj.IsSuccessful = False Then obj.ClientAddress = response
             Return obj
         End Function
@@ -157,7 +157,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             response = ""
             If request.IsAuthenticated = True Then Commands = ", output64:=""""" Else Commands = ""
 
-            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13152) & EscapeJsonValue(request.ApiKey) & ", Password:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & " , MFACode:=" & EscapeJsonValue(request.RequestUrl) & StringTable.StringTable.GetMessageText(13352) & Commands & "}", response)
+            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13152) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiKey) & ", Password:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & " , MFACode:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.RequestUrl) & StringTable.StringTable.GetMessageText(13352) & Commands & "}", response)
 
             If obj.IsSuccessful = False Then obj.ClientAddress = response : Return obj
 
@@ -175,7 +175,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             response = ""
             ' The MFACode field is sent only when RoutingServer3 is non-empty, so an empty string
             ' means no code is sent.
-            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13152) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiKey) & ", Password:=" & EscapeJsonValue(request.ApiSecret) & ", newPassword:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.UserEmail) & GetString(13352) & If(request.RoutingServer3 = "", "", ", MFACode:=" & EscapeJsonValue(request.RoutingServer3) & GetString(13352)) & "}", response)
+            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13152) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiKey) & ", Password:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & ", newPassword:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.UserEmail) & GetString(13352) & If(request.RoutingServer3 = "", "", ", MFACode:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.RoutingServer3) & GetString(13352)) & "}", response)
 
             If obj.IsSuccessful = False Then obj.ClientAddress = response : Return obj
 
@@ -191,7 +191,7 @@ Namespace WelroDex.SecurityUtilsv2_0
 
             response = ""
             ' Success is reported only through IsSuccessful. Nothing from the response is kept.
-            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13790) & EscapeJsonValue(request.ApiKey) & GetString(13880) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & GetString(7542), response)
+            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13790) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiKey) & GetString(13880) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & GetString(7542), response)
 
             If obj.IsSuccessful = False Then obj.ClientAddress = response : Return obj
 
@@ -205,7 +205,7 @@ Namespace WelroDex.SecurityUtilsv2_0
 
             response = ""
             ' The MFACode field is added only when RoutingServer3 is non-empty.
-            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13152) & EscapeJsonValue(request.ApiKey) & ", Password:=" & EscapeJsonValue(request.ApiSecret) & ", Lockview:=" & EscapeJsonValue(request.HostName) & GetString(13352) & If(request.RoutingServer3 = "", "", ", MFACode:=" & EscapeJsonValue(request.RoutingServer3) & StringTable.StringTable.GetMessageText(13352)) & "}", response)
+            obj.IsSuccessful = CallApi(request.DeviceId, request.StatusText, True, GetString(13436), GetString(13152) & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiKey) & ", Password:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.ApiSecret) & ", Lockview:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.HostName) & GetString(13352) & If(request.RoutingServer3 = "", "", ", MFACode:=" & ObsaTo.modJSONParser.EscapeJSONStringValue(request.RoutingServer3) & StringTable.StringTable.GetMessageText(13352)) & "}", response)
 
             If obj.IsSuccessful = False Then obj.ClientAddress = response : Return obj
 

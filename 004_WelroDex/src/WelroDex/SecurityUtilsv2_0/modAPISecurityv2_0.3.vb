@@ -77,7 +77,7 @@ Partial Public Module modAPISecurityv2_0
 
         ' DoProcess returns the request object with its results filled in. A Nothing result counts
         ' as failure and shows no message.
-        inParams = _comodLockForm.DoProcess(Form, AddressOf DispatchStep01, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        inParams = _comodLockForm.DoProcess(Form, AddressOf RequestAuthDetails, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If inParams IsNot Nothing AndAlso inParams.IsSuccessful = True Then
             outAuthDetails = inParams.AuthInfo
@@ -106,7 +106,7 @@ Partial Public Module modAPISecurityv2_0
         inParams.CoreApi = _comodMain.BridaToAPIv2_0
         inParams.DeviceId = _comodMain.BridaToAPIv2_0.ROUTING_SERVER
 
-        inParams = _comodLockForm.DoProcess(Form, AddressOf DispatchStep02, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        inParams = _comodLockForm.DoProcess(Form, AddressOf RequestUserList, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If inParams IsNot Nothing AndAlso inParams.IsSuccessful = True Then
             outUserList = inParams.Users
@@ -131,7 +131,7 @@ Partial Public Module modAPISecurityv2_0
         inParams.CoreApi = _comodMain.BridaToAPIv2_0
         inParams.DeviceId = _comodMain.BridaToAPIv2_0.ROUTING_SERVER
 
-        inParams = _comodLockForm.DoProcess(Form, AddressOf DispatchStep03, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        inParams = _comodLockForm.DoProcess(Form, AddressOf FetchBackupList, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If inParams IsNot Nothing AndAlso inParams.IsSuccessful = True Then
             outBackupList = inParams.BackupSets
@@ -159,7 +159,7 @@ Partial Public Module modAPISecurityv2_0
         inParams.CoreApi = _comodMain.BridaToAPIv2_0
         inParams.DeviceId = _comodMain.BridaToAPIv2_0.ROUTING_SERVER
 
-        inParams = _comodLockForm.DoProcess(Form, AddressOf DispatchStep04, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        inParams = _comodLockForm.DoProcess(Form, AddressOf FetchBackupListWithDetails, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If inParams IsNot Nothing AndAlso inParams.IsSuccessful = True Then
             Return True
@@ -185,7 +185,7 @@ Partial Public Module modAPISecurityv2_0
         inParams.CoreApi = _comodMain.BridaToAPIv2_0
         inParams.DeviceId = _comodMain.BridaToAPIv2_0.ROUTING_SERVER
 
-        inParams = _comodLockForm.DoProcess(Form, AddressOf DispatchStep05, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        inParams = _comodLockForm.DoProcess(Form, AddressOf FetchBackupByOptionalId, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If inParams IsNot Nothing AndAlso inParams.IsSuccessful = True Then
             Return True
@@ -213,7 +213,7 @@ Partial Public Module modAPISecurityv2_0
         inParams.CoreApi = _comodMain.BridaToAPIv2_0
         inParams.DeviceId = _comodMain.BridaToAPIv2_0.ROUTING_SERVER
 
-        inParams = _comodLockForm.DoProcess(Form, AddressOf DispatchStep06, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        inParams = _comodLockForm.DoProcess(Form, AddressOf FetchBackupByOptionalId, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If inParams IsNot Nothing AndAlso inParams.IsSuccessful = True Then
             Return True
@@ -237,7 +237,7 @@ Partial Public Module modAPISecurityv2_0
         inParams.CoreApi = _comodMain.BridaToAPIv2_0
         inParams.DeviceId = _comodMain.BridaToAPIv2_0.ROUTING_SERVER
 
-        inParams = _comodLockForm.DoProcess(Form, AddressOf DispatchStep07, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+        inParams = _comodLockForm.DoProcess(Form, AddressOf FetchSitesDepartments, inParams, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
         If inParams IsNot Nothing AndAlso inParams.IsSuccessful = True Then
             outSiteDepartmentsList = inParams.SitesDepartments

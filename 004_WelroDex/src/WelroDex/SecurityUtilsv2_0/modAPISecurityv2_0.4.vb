@@ -26,11 +26,11 @@ Namespace WelroDex.SecurityUtilsv2_0
             Params.RoutingServer3 = MasqueradeAs
             Params.SessionToken = UserEmail
             ' The site access changes are sent as a string in ResponseBody.
-            Params.ResponseBody = modAPISecurityv2_0.GetStringFromUserSiteAccessChanges(UserSiteAccessChanges)
+            Params.ResponseBody = BuildSiteAccessUpdateQuery(UserSiteAccessChanges)
             Params.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
             ' DoProcess hands back the request with its result filled in. When it returns Nothing
             ' the function returns False and shows no message.
-            Params = _comodLockForm.DoProcess(Form, AddressOf BridaToAPIv2_0.CreateUser, Params,,,, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Params = _comodLockForm.DoProcess(Form, AddressOf SubmitDataChange, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             If Not Params Is Nothing Then
                 If Params.IsSuccessful Then
                     'success
@@ -59,9 +59,9 @@ Namespace WelroDex.SecurityUtilsv2_0
             ' The new e-mail for the user goes in RequestBody, while SessionToken still names the
             ' user being changed.
             Params.RequestBody = ChangedUserEmail
-            Params.ResponseBody = modAPISecurityv2_0.GetStringFromUserSiteAccessChanges(UserSiteAccessChanges)
+            Params.ResponseBody = BuildSiteAccessUpdateQuery(UserSiteAccessChanges)
             Params.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
-            Params = _comodLockForm.DoProcess(Form, AddressOf BridaToAPIv2_0.UpdateUser, Params,,,, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Params = _comodLockForm.DoProcess(Form, AddressOf SubmitDataChangeWithBody, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             If Not Params Is Nothing Then
                 If Params.IsSuccessful Then
                     'success
@@ -86,7 +86,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             ' The new display name is sent in UserEmail.
             Params.UserEmail = DisplayName
             Params.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
-            Params = _comodLockForm.DoProcess(Form, AddressOf BridaToAPIv2_0.UpdateDisplayName, Params,,,, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Params = _comodLockForm.DoProcess(Form, AddressOf SubmitSiteAccessChange, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             If Not Params Is Nothing Then
                 If Params.IsSuccessful Then
                     'success
@@ -116,7 +116,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             Params.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
             ' The change request string built from the original and changed settings is carried in
             ' ErrorMessage.
-            Params.ErrorMessage = BridaToAPIv2_0.MakeChangeLoginSettingsRequestString(OrigLoginSettings, ChangedLoginSettings)
+            Params.ErrorMessage = BridaToAPIv2_0.GetLoginSettingsDiffString(OrigLoginSettings, ChangedLoginSettings)
             ' VB compares left to right, so this reads as (text <> "") = False. It is true only
             ' when the request string is empty or holds nothing but an empty LoginSettings
             ' element, meaning no setting changed; success is then reported without calling the
@@ -124,7 +124,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             If (Params.ErrorMessage.Replace("<LoginSettings></LoginSettings>", "") <> "" = False) Then
                 Return True
             End If
-            Params = _comodLockForm.DoProcess(Form, AddressOf BridaToAPIv2_0.ChangeLoginSettings, Params,,,, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Params = _comodLockForm.DoProcess(Form, AddressOf SendUpdateRequest, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             If Not Params Is Nothing Then
                 If Params.IsSuccessful Then
                     'success
@@ -150,7 +150,7 @@ Namespace WelroDex.SecurityUtilsv2_0
                 Params.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
             End If
 
-            Params = _comodLockForm.DoProcess(Form, AddressOf BridaToAPIv2_0.RequestPasswordReset, Params,,,, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Params = _comodLockForm.DoProcess(Form, AddressOf SendDetailedRequest, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             If Not Params Is Nothing Then
                 If Params.IsSuccessful Then
                     ' The reset GUID is read from MfaCode, and outGUID is only written on success.
@@ -171,7 +171,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             Params.SiteName = ForSite
             Params.RoutingServer = BridaToAPIv2_0.ROUTING_SERVER
 
-            Params = _comodLockForm.DoProcess(Form, AddressOf BridaToAPIv2_0.GetPureAPIDetailsFromAccess, Params,,,, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Params = _comodLockForm.DoProcess(Form, AddressOf FetchSiteDetails, Params, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             If Not Params Is Nothing Then
                 ' When RetVal is false, the error text is read from Error, unlike the ApiRequest
                 ' calls, which use ClientAddress.
@@ -218,14 +218,14 @@ Namespace WelroDex.SecurityUtilsv2_0
             Params.CoreApi = BridaToAPIv2_0
             Params.ApiKey = Email
             Params.ApiSecret = Password
-            Params.StatusText = BridaToAPIv2_0.Email
+            Params.StatusText = BridaToAPIv2_0.PassThroughIPFromWebServer
             Params.RoutingServer3 = MasqueradeAs
             Params.UserEmail = DisplayNameMoveToServerFromLocOpts
             Params.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
 
             ' With no form passed, no message box is shown here. On failure the server text goes
             ' to outError instead, and outError stays unchanged when DoProcess returns Nothing.
-            Params = _comodLockForm.DoProcess(Nothing, AddressOf BridaToAPIv2_0.RequestOwnAuthDetails, Params)
+            Params = _comodLockForm.DoProcess(Nothing, AddressOf RequestAuthDetails, Params, "", "", False)
             If Not Params Is Nothing Then
                 If Params.IsSuccessful Then
                     'success

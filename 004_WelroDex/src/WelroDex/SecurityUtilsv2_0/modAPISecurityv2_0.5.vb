@@ -14,7 +14,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             ' DoProcess returns Object and the cast turns it back into an ApiRequest, so a result
             ' of any other type throws InvalidCastException instead of returning False. The
             ' response replaces the request in vm, so the fields set above are not read again.
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep15, vm, "", "", False, True, False), ApiRequest)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf RequestPasswordChange, vm, "", "", False, True, False), ApiRequest)
             Dim R As Boolean = False
             If Not (vm Is Nothing) Then
                 ' On failure the service's error text is read from ClientAddress.
@@ -49,7 +49,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             vm.RoutingServer3 = MasqueradeAs
             vm.CoreApi = BridaToAPIv2_0
             vm.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep16, vm, "", "", False, True, False), ApiRequest)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf RequestUserList, vm, "", "", False, True, False), ApiRequest)
             Dim R As Boolean = False
             If Not (vm Is Nothing) Then
                 If vm.IsSuccessful = True Then
@@ -78,7 +78,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             vm.RoutingServer3 = MasqueradeAs
             vm.CoreApi = BridaToAPIv2_0
             vm.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep17, vm, "", "", False, True, False), ApiRequest)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf FetchBackupList, vm, "", "", False, True, False), ApiRequest)
             Dim R As Boolean = False
             If Not (vm Is Nothing) Then
                 If vm.IsSuccessful = True Then
@@ -112,7 +112,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             vm.Backups = Collection
             vm.CoreApi = BridaToAPIv2_0
             vm.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep18, vm, "", "", False, True, False), ApiRequest)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf FetchBackupListWithDetails, vm, "", "", False, True, False), ApiRequest)
             Dim outBackupCommit As Boolean = False
             If Not (vm Is Nothing) Then
                 If vm.IsSuccessful = True Then
@@ -142,7 +142,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             vm.Backups = Collection
             vm.CoreApi = BridaToAPIv2_0
             vm.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep19, vm, "", "", False, True, False), ApiRequest)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf FetchBackupByOptionalId, vm, "", "", False, True, False), ApiRequest)
             Dim R As Boolean = False
             If Not (vm Is Nothing) Then
                 If vm.IsSuccessful = True Then
@@ -171,7 +171,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             vm.RoutingServer3 = MasqueradeAs
             vm.CoreApi = BridaToAPIv2_0
             vm.DeviceId = BridaToAPIv2_0.ROUTING_SERVER
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep20, vm, "", "", False, True, False), ApiRequest)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf FetchSitesDepartments, vm, "", "", False, True, False), ApiRequest)
             Dim R As Boolean = False
             If Not (vm Is Nothing) Then
                 If vm.IsSuccessful = True Then
@@ -205,8 +205,8 @@ Namespace WelroDex.SecurityUtilsv2_0
             ' The site access changes are turned into a string by GetAccessChangesString, not by
             ' the BuildSiteAccessUpdateQuery builder that UpdateUser uses, so the two requests do
             ' not share a format by construction.
-            vm.ResponseBody = CStr(GetAccessChangesString(UserSiteAccessChanges))
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep21, vm, "", "", False, True, False), ApiRequest)
+            vm.ResponseBody = BuildSiteAccessUpdateQuery(UserSiteAccessChanges)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf SubmitDataChange, vm, "", "", False, True, False), ApiRequest)
             Dim outSuccess As Boolean = False
             If vm IsNot Nothing Then
                 If vm.IsSuccessful = True Then
@@ -240,7 +240,7 @@ Namespace WelroDex.SecurityUtilsv2_0
             ' The access changes are built by BuildSiteAccessUpdateQuery and sent in ResponseBody,
             ' the same field CreateUser fills from GetAccessChangesString.
             vm.ResponseBody = BuildSiteAccessUpdateQuery(UserSiteAccessChanges)
-            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep22, vm, "", "", False, True, False), ApiRequest)
+            vm = CType(_comodLockForm.DoProcess(Nothing, AddressOf SubmitDataChangeWithBody, vm, "", "", False, True, False), ApiRequest)
             Dim outSuccess As Boolean = False
             If vm IsNot Nothing Then
                 If vm.IsSuccessful = True Then

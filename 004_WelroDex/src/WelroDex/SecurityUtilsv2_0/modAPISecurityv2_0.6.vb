@@ -25,7 +25,7 @@ Partial Public Module modAPISecurityv2_0
         TempRet.CoreApi = BridaToAPIv2_0
 
 
-        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep23, TempRet, "", "", False, True, False)
+        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf SubmitSiteAccessChange, TempRet, "", "", False, True, False)
         If TempRet Is Nothing Then
             Return False
         ElseIf TempRet.IsSuccessful Then
@@ -57,7 +57,7 @@ Partial Public Module modAPISecurityv2_0
             Return True
         End If
 
-        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep24, TempRet, "", "", False, True, False)
+        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf SendUpdateRequest, TempRet, "", "", False, True, False)
 
         If TempRet Is Nothing Then
             Return False
@@ -84,7 +84,7 @@ Partial Public Module modAPISecurityv2_0
         TempRet.ApiKey = Email
 
 
-        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep25, TempRet, "", "", False, True, False)
+        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf SendDetailedRequest, TempRet, "", "", False, True, False)
 
         If TempRet Is Nothing Then
             Return False
@@ -110,7 +110,7 @@ Partial Public Module modAPISecurityv2_0
         TempRet.MfaCode = RequestGUID
 
 
-        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep26, TempRet, "", "", False, True, False)
+        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf SendQueryRequest, TempRet, "", "", False, True, False)
 
         If TempRet Is Nothing Then
             Return False
@@ -139,7 +139,7 @@ Partial Public Module modAPISecurityv2_0
         TempRet.SiteName = ForSite
 
 
-        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf DelegateCache.SharedInstance.DispatchStep27, TempRet, "", "", False, True, False)
+        TempRet = _comodLockForm.DoProcess(Nothing, AddressOf FetchSiteDetails, TempRet, "", "", False, True, False)
 
         If TempRet Is Nothing Then
             Return False

@@ -357,8 +357,9 @@ Partial Public Module modAPIStaffv2_0
 
     cst.IsActive = call_details.CoreApi.UpdateMobileStaffList(_comodMain.GetAuditDescription(), _
                                                               call_details.Title, _
-                                                              call_details.MobileItems, _
+                                                              call_details.MobileStaffListFileLines, _
                                                               cst.Code)
+    If cst.Code <> "" Then cst.Codes.Add(cst.Code)
 
     Return cst
 

@@ -18,7 +18,7 @@ Partial Public Module modAPIStaffv2_0
         oWrite.LocalRefresh = New ObsaTo.Core.LocalCopyRefresh(True)
 
         ' A Nothing result from DoProcess is reported with gsDFTD.
-        oWrite = DoProcess(Nothing, AddressOf ProcessWriteStaffList, oWrite, "", "", False, True, False)
+        oWrite = DoProcess(Nothing, AddressOf UpdateStaffRecord, oWrite, "", "", False, True, False)
 
         If oWrite Is Nothing Then
             outError = gsDFTD
@@ -40,7 +40,7 @@ Partial Public Module modAPIStaffv2_0
             oRead.SiteCode = SiteName
             oRead.CoreApi = WL
 
-            oRead = DoProcess(Nothing, AddressOf ProcessReadStaffList, oRead, "", "", False, True, False)
+            oRead = DoProcess(Nothing, AddressOf QueryStaffWithDepartments, oRead, "", "", False, True, False)
 
             If oRead Is Nothing Then
                 outError = CStr(CreateObjectFromId(16708)) & outError
@@ -103,7 +103,7 @@ Partial Public Module modAPIStaffv2_0
             .IsTerminated = GetHRDetail
         }
 
-        oDo = DoProcess(Nothing, AddressOf ProcessReadStaffItem, oDo, "", "", False, True, False)
+        oDo = DoProcess(Nothing, AddressOf QueryStaffItemWithNotes, oDo, "", "", False, True, False)
 
         ' outError is left untouched on this path.
         If oDo Is Nothing Then
@@ -169,7 +169,7 @@ Partial Public Module modAPIStaffv2_0
             .CoreSession = WL,
             .LocalRefresh = New ObsaTo.Core.LocalCopyRefresh(True)
         }
-        oDo = DoProcess(Nothing, AddressOf ProcessWriteStaffListItem, oDo, "", "", False, True, False)
+        oDo = DoProcess(Nothing, AddressOf SaveStaffItemWithNotes, oDo, "", "", False, True, False)
 
         If oDo Is Nothing Then
             outError = gsDFTD
@@ -235,7 +235,7 @@ Partial Public Module modAPIStaffv2_0
             .StaffListResult = ReplacementMembers
             .CoreSession = WL
 
-            oDo = DoProcess(Nothing, AddressOf ProcessReplaceSelectedMembers, oDo, "", "", False, True, False)
+            oDo = DoProcess(Nothing, AddressOf ReplaceSelectedStaff, oDo, "", "", False, True, False)
             ' This loop runs once. Exit Do acts as a single exit point for every outcome.
             Do
 
@@ -286,7 +286,7 @@ Partial Public Module modAPIStaffv2_0
             .CoreApi = WL
         End With
 
-        oProc = DoProcess(Nothing, AddressOf ProcessUpdateMobileClockUserList, oProc, "", "", False, True, False)
+        oProc = DoProcess(Nothing, AddressOf SaveMobileStaffList, oProc, "", "", False, True, False)
 
         Dim OK As Boolean
         ' outError is set only on failure or when codes are returned. Otherwise it keeps its

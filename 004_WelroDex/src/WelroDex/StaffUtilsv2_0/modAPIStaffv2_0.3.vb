@@ -228,6 +228,15 @@ Namespace WelroDex.StaffUtilsv2_0
             Return Nothing
         End Function
 
+        ''' <summary>
+        ''' The same lookup on the clGroups types: Nothing when the code is not in the list.
+        ''' </summary>
+        Public Function GetPayGroup(ByVal stfUse As ObsaTo.Core.StaffList, ByVal StaffCode As String, ByVal payUse As clGroups.clPayGroup) As clGroups.clGroup
+            Dim ix As Integer = IndexOf(stfUse, StaffCode, True)
+            If ix = -1 Then Return Nothing
+            Return modAPIStaffListItem.GetPayGroup(stfUse.Items(ix), payUse)
+        End Function
+
         Public Function GetPayGroup(ByVal stfUse As List(Of ObsaTo.Core.StaffListItem), ByVal StaffCode As String, ByVal payUse As ObsaTo.Core.PayGroup) As ObsaTo.Core.Group
             Dim idx As Integer = IndexOf(stfUse, StaffCode, True)
             If idx <> -1 Then

@@ -108,7 +108,7 @@ Partial Public Module modAPIStaffv2_0
         Dim oAccessResults As AuditRequest
 
 
-        oAccessResults = CType(DoProcess(Form, AddressOf AccessSiteForGetAudit, oProcessParameters, "", "", False, ReEnableControlsOnSuccess, False), AuditRequest)
+        oAccessResults = CType(DoProcess(Form, AddressOf QueryStaffAudit, oProcessParameters, "", "", False, ReEnableControlsOnSuccess, False), AuditRequest)
 
         ' A Nothing result gives False with no message here, and outAuditList is left as the
         ' caller passed it.

@@ -53,7 +53,7 @@ Partial Public Module modAPIStaffv2_0
             RequestInternal.CoreApi = BridaToAPIv2_0
 
             'Unhappy re:Setting Staff to change - Must check..
-            RESASInternal = CType(_comodLockForm.DoProcess(Form, AddressOf Read_STAFFv2_0_Split, RequestInternal, "", "", False, ReenableControlsOnSuccess_Internal, SuppressAllErrorMessages), AuditRequest)
+            RESASInternal = CType(_comodLockForm.DoProcess(Form, AddressOf QueryStaffWithDepartments, RequestInternal, "", "", False, ReenableControlsOnSuccess_Internal, SuppressAllErrorMessages), AuditRequest)
         End If
 
         ' The out parameters are left untouched whenever False is returned.
@@ -206,7 +206,7 @@ Partial Public Module modAPIStaffv2_0
         RequestInternal.CoreApi = BridaToAPIv2_0
 
         'Unhappy re:Setting Staff to change - Must check..
-        RESASInternal = CType(_comodLockForm.DoProcess(Form, AddressOf Read_STAFFv2_0_with_States, RequestInternal, "", "", False, ReEnableControlsOnSuccess, False), AuditRequest)
+        RESASInternal = CType(_comodLockForm.DoProcess(Form, AddressOf QueryStaffWithStates, RequestInternal, "", "", False, ReEnableControlsOnSuccess, False), AuditRequest)
 
         If Not RESASInternal Is Nothing Then
             If RESASInternal.IsSaved = True Then

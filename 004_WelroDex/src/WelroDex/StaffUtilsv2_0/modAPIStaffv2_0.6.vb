@@ -27,7 +27,7 @@ Namespace WelroDex.StaffUtilsv2_0
 
             ' A Nothing result returns False without a message here, whereas an unsaved result
             ' shows its ErrorMessage first.
-            oReadStaffResult = DoProcess(Form, AddressOf ReadDBProcessStuff, _ReadStaffParams, "", "", False, ReEnableControlsOnSuccess, False)
+            oReadStaffResult = DoProcess(Form, AddressOf QueryStaffItemWithNotes, _ReadStaffParams, "", "", False, ReEnableControlsOnSuccess, False)
 
             If oReadStaffResult Is Nothing Then
                 Return False
@@ -71,7 +71,7 @@ Namespace WelroDex.StaffUtilsv2_0
             _ReadStaffDetailParams.EffectiveDate = ExcludeStaffTerminatedBefore
             _ReadStaffDetailParams.CoreApi = BridaToAPIv2_0
 
-            oReadStaffDetailResult = DoProcess(Form, AddressOf ReadStaffDetailDBProcessStuff, _ReadStaffDetailParams, "", "", False, ReEnableControlsOnSuccess, False)
+            oReadStaffDetailResult = DoProcess(Form, AddressOf QueryStaffDetail, _ReadStaffDetailParams, "", "", False, ReEnableControlsOnSuccess, False)
 
             If oReadStaffDetailResult Is Nothing Then
                 ReadDetail = False
@@ -125,7 +125,7 @@ Namespace WelroDex.StaffUtilsv2_0
                 _WriteStaffParams.LocalRefresh = New ObsaTo.Core.LocalCopyRefresh(True)
             End If
 
-            oWriteResult = DoProcess(Form, AddressOf WriteDBProcessStuff, _WriteStaffParams, "", "", False, ReEnableControlsOnSuccess, False)
+            oWriteResult = DoProcess(Form, AddressOf SaveStaffItemWithNotes, _WriteStaffParams, "", "", False, ReEnableControlsOnSuccess, False)
 
             If oWriteResult Is Nothing Then
                 Return False
@@ -217,7 +217,7 @@ Namespace WelroDex.StaffUtilsv2_0
                 _WriteStaffParams.LocalRefresh = New ObsaTo.Core.LocalCopyRefresh(True)
             End If
 
-            oWriteResult = DoProcess(Form, AddressOf WriteDBProcessStuff_List, _WriteStaffParams, "", "", False, ReEnableControlsOnSuccess, False)
+            oWriteResult = DoProcess(Form, AddressOf UpdateStaffRecord, _WriteStaffParams, "", "", False, ReEnableControlsOnSuccess, False)
 
             If oWriteResult Is Nothing Then
                 Return False
@@ -288,7 +288,7 @@ Namespace WelroDex.StaffUtilsv2_0
             _ReplaceMembersParams.SiteName3 = SiteName
             _ReplaceMembersParams.CoreSession = BridaToAPIv2_0
 
-            oReplaceMembersResult = DoProcess(Form, AddressOf ReplaceSelectedMembersDBProcessStuff, _ReplaceMembersParams, "", "", False, ReEnableControlsOnSuccess, False)
+            oReplaceMembersResult = DoProcess(Form, AddressOf ReplaceSelectedStaff, _ReplaceMembersParams, "", "", False, ReEnableControlsOnSuccess, False)
 
             If oReplaceMembersResult Is Nothing Then
                 Return False

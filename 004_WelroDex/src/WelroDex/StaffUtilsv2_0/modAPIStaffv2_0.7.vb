@@ -24,7 +24,7 @@ Partial Public Module modAPIStaffv2_0
 
         ' DoProcess hands back the request object, so results are read from the returned proc and
         ' not from the one built above.
-        proc = _comodLockForm.DoProcess(Form, AddressOf RoutineHolder.Instance2.ForwardPercentage09, proc, "", "", False, ReEnableControlsOnSuccess, False)
+        proc = _comodLockForm.DoProcess(Form, AddressOf CheckStaffSiteRemoval, proc, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc.Succeeded Then
             outSiteUsage = New SiteUsage(proc.SiteUsage2)
@@ -47,7 +47,7 @@ Partial Public Module modAPIStaffv2_0
         proc.MobileStaffListFileLines = MobileStaffListFileLines
         proc.CoreApi = _comodMain.BridaToAPIv2_0
 
-        proc = _comodLockForm.DoProcess(Form, AddressOf RoutineHolder.Instance2.ForwardPercentage10, proc, "", "", False, ReEnableControlsOnSuccess, False)
+        proc = _comodLockForm.DoProcess(Form, AddressOf SaveMobileStaffList, proc, "", "", False, ReEnableControlsOnSuccess, False)
 
         If proc Is Nothing Then
             Return False
@@ -136,7 +136,7 @@ Partial Public Module modAPIStaffv2_0
         proc.StaffId = StaffId
         proc.CoreApi = WL
 
-        proc = _comodLockForm.DoProcess(Nothing, AddressOf RoutineHolder.Instance2.ForwardPercentage11, proc, "", "", False, True, False)
+        proc = _comodLockForm.DoProcess(Nothing, AddressOf QueryStaffAudit, proc, "", "", False, True, False)
 
         'stuff returned in proc here
         If proc Is Nothing Then
@@ -168,7 +168,7 @@ Partial Public Module modAPIStaffv2_0
         proc.SiteCode = SiteName
         proc.CoreApi = WL
 
-        proc = _comodLockForm.DoProcess(Nothing, AddressOf RoutineHolder.Instance2.ForwardPercentage12, proc, "", "", False, True, False)
+        proc = _comodLockForm.DoProcess(Nothing, AddressOf QueryStaffWithDepartments, proc, "", "", False, True, False)
 
         If proc Is Nothing Then
             Read = False
@@ -247,7 +247,7 @@ Partial Public Module modAPIStaffv2_0
         proc.SiteCode = SiteName
         proc.CoreApi = WL
 
-        proc = _comodLockForm.DoProcess(Nothing, AddressOf RoutineHolder.Instance2.ForwardPercentage13, proc, "", "", False, True, False)
+        proc = _comodLockForm.DoProcess(Nothing, AddressOf QueryStaffWithStates, proc, "", "", False, True, False)
 
         If proc.IsSaved Then
             outStaff = proc.StaffStates
@@ -266,7 +266,7 @@ Partial Public Module modAPIStaffv2_0
         proc.EffectiveDate = ExcludeStaffTerminatedBefore
         proc.CoreApi = WL
 
-        proc = _comodLockForm.DoProcess(Nothing, AddressOf RoutineHolder.Instance2.ForwardPercentage14, proc, "", "", False, True, False)
+        proc = _comodLockForm.DoProcess(Nothing, AddressOf QueryStaffDetail, proc, "", "", False, True, False)
 
         If proc Is Nothing Then
             Return False
@@ -290,7 +290,7 @@ Partial Public Module modAPIStaffv2_0
         proc.EffectiveDate = excludeStaffTerminatedBefore
         proc.CoreApi = wl
 
-        proc = _comodLockForm.DoProcess(Nothing, AddressOf RoutineHolder.Instance2.ForwardPercentage15, proc, "", "", False, True, False)
+        proc = _comodLockForm.DoProcess(Nothing, AddressOf QueryHrStaffList, proc, "", "", False, True, False)
         If proc Is Nothing Then
             Return False
         ElseIf proc.IsSaved Then

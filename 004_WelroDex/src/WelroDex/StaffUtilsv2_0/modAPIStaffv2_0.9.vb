@@ -50,7 +50,7 @@ Partial Public Module modAPIStaffv2_0
 
         Dim r As SiteRemovalRequest = _comodLockForm.DoProcess( _
             Nothing, _
-            AddressOf GetSiteUsage, _
+            AddressOf CheckStaffSiteRemoval, _
             p, _
             "", _
             "", _
@@ -88,7 +88,7 @@ Partial Public Module modAPIStaffv2_0
         Public SiteDepartments As Departments
         Public EffectiveDate As DateTime
         Public StaffDetails As StaffDetailList
-        Public HrStaffListResult As HRStaffList
+        Public HrStaffList As HRStaffList
         Public ErrorMessage As String
         Public IsSaved As Boolean
         Public CoreApi As Core
@@ -126,7 +126,7 @@ Partial Public Module modAPIStaffv2_0
 
     Private Class MobileUserListRequest
         Public Title As String
-        Public Names As New List(Of String)
+        Public MobileStaffListFileLines As New List(Of String)
         Public Code As String
         Public Codes As New List(Of String)
         Public IsActive As Boolean

@@ -158,7 +158,7 @@ Partial Public Module modAPITimesheetFillv2_0
             ' Backwards because a piece may be removed, or a new one inserted at S + 1, during the
             ' pass.
             For S As Integer = Missing.Count - 1 To 0 Step -1
-                Dim OverLap As Integer = OverlapMinutes(MissingFromThisList(SS), Missing(S))
+                Dim OverLap As Integer = _Split.modAPISplit.OverlapMinutes(MissingFromThisList(SS), Missing(S))
                 If OverLap > 0 Then
                     ' An overlap equal to the piece's full length means the roster split covers it
                     ' entirely.

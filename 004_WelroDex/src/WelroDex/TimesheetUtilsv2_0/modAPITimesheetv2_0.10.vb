@@ -72,7 +72,7 @@ cont:
 
         Private Function RoleAppliesToPublicHolidaySplit(GarviDex As ObsaTo.Core.GarviDexSettings, PubHols As ObsaTo.Core.PubHols, LocHols As ObsaTo.Core.PubHols, StartDate As Date, IndexOfDay As Integer, payUse As ObsaTo.Core.PayGroup, IndexOfPayItem As Integer, Split As ObsaTo.Core.Timesheet.Split) As Boolean
             Dim IsPH As Boolean
-            Dim PHParts As List(Of ObsaTo.Core.Timesheet.PHPart) = GetPHPartsForDay(StartDate.AddDays(IndexOfDay), PubHols, LocHols, True, GarviDex)
+            Dim PHParts As List(Of ObsaTo.Core.Timesheet.PHPart) = PubHolsUtilsv2_0.modAPIPubHolsv2_0.GetPHPartsForDay(StartDate.AddDays(IndexOfDay), PubHols, LocHols, True, GarviDex)
 
             'Is this a public holiday?
             If payUse.Roles(IndexOfPayItem).ApplicPHOnly Then
@@ -95,7 +95,7 @@ cont:
                 ' For roles that do not apply on public holidays, a single minute of overlap with
                 ' any holiday part is enough to clear the role.
                 For numD2 As Integer = 0 To PHParts.Count - 1
-                    If CalculateOverlapMinutes(PHParts(numD2).StartDate, PHParts(numD2).EndDate, Split.StartTime, Split.EndTime) > 0 Then Return False
+                    If OverlapMinutes(PHParts(numD2).StartDate, PHParts(numD2).EndDate, Split.StartTime, Split.EndTime) > 0 Then Return False
                 Next
             End If
 
@@ -103,12 +103,12 @@ cont:
             Dim TSDays As Integer = CInt((Split.StartTime.Date - StartDate.Date).TotalDays)
             Dim TSDaysOfSplit As Integer = CInt((Split.EndTime.Date - StartDate.Date).TotalDays)
 
-            If payUse.Roles(IndexOfPayItem).NADays(modAPISitev2_0.ConvertToPublicDayOfWeek(GarviDex.StartingWeekDayIndex, TSDays)) Then
+            If payUse.Roles(IndexOfPayItem).NADays(_comodMain.ConvertDayIndexToMondayBasedDayIndex(GarviDex.StartingWeekDayIndex, TSDays)) Then
                 'We no longer need to apply this day..
                 Return False
             End If
 
-            If payUse.Roles(IndexOfPayItem).NADays(modAPISitev2_0.ConvertToPublicDayOfWeek(GarviDex.StartingWeekDayIndex, TSDaysOfSplit)) Then
+            If payUse.Roles(IndexOfPayItem).NADays(_comodMain.ConvertDayIndexToMondayBasedDayIndex(GarviDex.StartingWeekDayIndex, TSDaysOfSplit)) Then
                 Return False
             End If
 
@@ -130,7 +130,7 @@ cont:
             args.Site = WL
             args.Refresh = New ObsaTo.Core.LocalCopyRefresh(True)
 
-            outRet = _comodLockForm.DoProcess(Nothing, AddressOf WriteHelper, args, "", "", False, True, False)
+            outRet = _comodLockForm.DoProcess(Nothing, AddressOf SaveTimesheet, args, "", "", False, True, False)
 
             ' No result returns False and leaves outError unchanged.
             If outRet Is Nothing Then
@@ -184,7 +184,7 @@ cont:
             args.TimesheetType = Type
             args.TargetTimesheet = Replacement
 
-            outRet = _comodLockForm.DoProcess(Nothing, AddressOf ReplaceHelper, args, "", "", False, True, False)
+            outRet = _comodLockForm.DoProcess(Nothing, AddressOf ReplaceTimesheetData, args, "", "", False, True, False)
 
             If outRet Is Nothing Then
                 Replace = False
@@ -211,7 +211,7 @@ cont:
 
             ' The return value of Read is ignored. On failure the caller gets whatever OldTS holds
             ' and the reason in outError.
-            Read(WL, SiteName, Core.TimesheetType.Live, oldTSDate, oldTSEDate, OldTS, Nothing, outError)
+            Read(WL, SiteName, Core.TimesheetType.ORIGINAL, oldTSDate, oldTSEDate, OldTS, Nothing, outError)
 
             Return OldTS
         End Function

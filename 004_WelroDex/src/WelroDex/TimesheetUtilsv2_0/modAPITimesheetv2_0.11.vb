@@ -6,7 +6,7 @@ Imports WelroDex.AwardUtilsv2_0.modAPIAwardv2_0
 
 Namespace WelroDex.TimesheetUtilsv2_0
 Partial Public Module modAPITimesheetv2_0
-    Private Function BuildStaffDays(BridaToAPIv2_0 As Core, SiteCode As String, StartDate As Date, SaveInTimesheet As Boolean, Last28Days As Boolean, StaffCode As String, ByRef Err As String) As Dictionary(Of String, EightFourTwoWeekBaseTS.Days)
+    Private Function BuildStaffDays(BridaToAPIv2_0 As Core, SiteCode As String, StartDate As Date, SaveInTimesheet As Boolean, Last28Days As Boolean, StaffCode As String, ByRef Err As String) As Dictionary(Of String, AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days)
         ' Both branches read a 28-day window, StartDate to StartDate + 27. When the read fails,
         ' Err is set by the reader and an empty dictionary is returned.
         If SaveInTimesheet Then
@@ -29,7 +29,7 @@ Partial Public Module modAPITimesheetv2_0
                 Return MergeShiftsByStaff(TSShifts, New Core.RosterShiftsList, StartDate, StaffCode)
             End If
         End If
-        Return New Dictionary(Of String, EightFourTwoWeekBaseTS.Days)
+        Return New Dictionary(Of String, AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days)
     End Function
 
     ''' <summary>
@@ -37,7 +37,7 @@ Partial Public Module modAPITimesheetv2_0
     ''' the number of days from StartDate. An empty StaffCode takes every staff member; otherwise
     ''' only that code is kept.
     ''' </summary>
-    Private Function MergeShiftsByStaff(Timesheet As Core.TimesheetShiftsList, ByRef Roster As Core.RosterShiftsList, StartDate As Date, StaffCode As String) As Dictionary(Of String, EightFourTwoWeekBaseTS.Days)
+    Private Function MergeShiftsByStaff(Timesheet As Core.TimesheetShiftsList, ByRef Roster As Core.RosterShiftsList, StartDate As Date, StaffCode As String) As Dictionary(Of String, AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days)
         'Firstly remove any roster days which already have a corresponding timesheet day and that timesheet has been submitted
         Dim SubmittedDates As New List(Of Date)
 
@@ -54,7 +54,7 @@ Partial Public Module modAPITimesheetv2_0
             End If
         Next
 
-        Dim Days As New Dictionary(Of String, EightFourTwoWeekBaseTS.Days)
+        Dim Days As New Dictionary(Of String, AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days)
 
         ' Timesheet days are written first and roster days second. Each write replaces the whole
         ' day entry for that staff and index, so on a day that is not submitted the roster shift
@@ -68,7 +68,7 @@ Partial Public Module modAPITimesheetv2_0
                 If StaffCode = "" OrElse Shift.StaffCode = StaffCode Then
                     For Spl = 0 To Shift.Splits.Count - 1
                         If Not Days.ContainsKey(StaffMemberInDays) Then
-                            Days.Add(StaffMemberInDays, New EightFourTwoWeekBaseTS.Days)
+                            Days.Add(StaffMemberInDays, New AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days)
                         End If
                         ' Both dates are whole days, so n is exact. For example, a shift on
                         ' StartDate + 3 lands in DayEntries(3).
@@ -90,7 +90,7 @@ Partial Public Module modAPITimesheetv2_0
                 If StaffCode = "" OrElse Shift.StaffCode = StaffCode Then
                     For Spl = 0 To Shift.Splits.Count - 1
                         If Not Days.ContainsKey(StaffMemberInDays) Then
-                            Days.Add(StaffMemberInDays, New EightFourTwoWeekBaseTS.Days)
+                            Days.Add(StaffMemberInDays, New AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days)
                         End If
                         Dim n As Integer = (TSDate - StartDate).TotalDays
                         AddRosterSplit(Days, StaffMemberInDays, n, Shift.Splits(Spl))
@@ -102,10 +102,10 @@ Partial Public Module modAPITimesheetv2_0
         Return Days
     End Function
 
-    Private Sub AddTimesheetSplitToTimes(ByRef Days As Dictionary(Of String, EightFourTwoWeekBaseTS.Days), StaffMemberInDays As String, n As Integer, Detail As Core.TimesheetSplitDetail)
+    Private Sub AddTimesheetSplitToTimes(ByRef Days As Dictionary(Of String, AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days), StaffMemberInDays As String, n As Integer, Detail As Core.TimesheetSplitDetail)
         ' A new Day is created for every split, so each call replaces whatever that staff member
         ' already had on day n.
-        Days(StaffMemberInDays).DayEntries(n) = New EightFourTwoWeekBaseTS.Day
+        Days(StaffMemberInDays).DayEntries(n) = New AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Day
         Dim Split As New Core.Timesheet.Split With {.StartTime = Detail.StartTime, .EndTime = Detail.EndTime, .Role = Detail.Role}
         If Days(StaffMemberInDays).DayEntries(n).Shift Is Nothing Then
             Days(StaffMemberInDays).DayEntries(n).Shift = New Core.Timesheet.Shift
@@ -115,8 +115,8 @@ Partial Public Module modAPITimesheetv2_0
         Shift.Splits = New Core.APIIDList(Of Core.Timesheet.Split) From {Split}
     End Sub
 
-    Private Sub AddRosterSplit(ByRef Days As Dictionary(Of String, EightFourTwoWeekBaseTS.Days), StaffMemberInDays As String, n As Integer, Detail As Core.RosterSplitDetail)
-        Days(StaffMemberInDays).DayEntries(n) = New EightFourTwoWeekBaseTS.Day
+    Private Sub AddRosterSplit(ByRef Days As Dictionary(Of String, AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Days), StaffMemberInDays As String, n As Integer, Detail As Core.RosterSplitDetail)
+        Days(StaffMemberInDays).DayEntries(n) = New AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS.Day
         Dim Split As New Core.Timesheet.Split With {.StartTime = Detail.StartTime, .EndTime = Detail.EndTime, .Role = Detail.Role}
         Dim Shift As Core.Timesheet.Shift = Days(StaffMemberInDays).DayEntries(n).Shift
         Shift.StaffCode = StaffMemberInDays

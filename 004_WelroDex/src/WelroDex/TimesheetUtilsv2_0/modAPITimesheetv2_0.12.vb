@@ -119,7 +119,7 @@ Partial Public Module modAPITimesheetv2_0
                 Else
                     mainPaySubmitted = False
                     mainPay = Nothing
-                    If Not ReadExisting(bridaToAPIObj, payrollGarviDex.Sites(mainSiteRow).SiteName, Core.TimesheetType.PAY, startDate, mainPay, Nothing, mainPaySubmitted, outError, False) Then
+                    If Not ReadExisting(bridaToAPIObj, payrollGarviDex.Sites(mainSiteRow).SiteName, Core.TimesheetType.PAYROLL, startDate, mainPay, Nothing, mainPaySubmitted, outError, False) Then
                         Return False
                     End If
 
@@ -216,7 +216,7 @@ Partial Public Module modAPITimesheetv2_0
                 Else
                     paySubmitted = False
                     payTimesheet = Nothing
-                    If Not ReadExisting(bridaToAPIObj, payrollGarviDex.Sites(siteRow).SiteName, Core.TimesheetType.PAY, startDate, payTimesheet, Nothing, paySubmitted, outError, False) Then
+                    If Not ReadExisting(bridaToAPIObj, payrollGarviDex.Sites(siteRow).SiteName, Core.TimesheetType.PAYROLL, startDate, payTimesheet, Nothing, paySubmitted, outError, False) Then
                         Return False
                     End If
 
@@ -290,7 +290,7 @@ Partial Public Module modAPITimesheetv2_0
                 Return False
             End If
         Else
-            If Not ReadExisting(bridaToAPIObj, payrollGarviDex.Sites(siteRow).SiteName, Core.TimesheetType.PAY, startDate, outOrigSubmittedv2_0, outSubmittedToChangev2_0, False, outError, True) Then
+            If Not ReadExisting(bridaToAPIObj, payrollGarviDex.Sites(siteRow).SiteName, Core.TimesheetType.PAYROLL, startDate, outOrigSubmittedv2_0, outSubmittedToChangev2_0, False, outError, True) Then
                 Return False
             End If
         End If

@@ -116,7 +116,7 @@ Partial Public Module modAPITimesheetv2_0
                 Dim s2 As Core.Timesheet.Shift = WSO.Days(dtEvi).Shifts(a)
 
                 For b = 0 To s.Splits.Count - 1
-                    Dim f As Core.TimesheetSplitDetail = s.Splits.Item(b)
+                    Dim f As Core.TimesheetSplitDetail = s.Splits(b)
 
                     Dim f2 As New Core.Timesheet.Split
 
@@ -184,7 +184,7 @@ Partial Public Module modAPITimesheetv2_0
                     Dim s2 As Core.Timesheet.Shift = CombineInto.Days(dtEvi).Shifts(a)
 
                     For b = 0 To RS.Splits.Count - 1
-                        Dim D As Core.RosterSplitDetail = RS.Splits.Item(b)
+                        Dim D As Core.RosterSplitDetail = RS.Splits(b)
 
                         Dim D2 As New Core.Timesheet.Split
 

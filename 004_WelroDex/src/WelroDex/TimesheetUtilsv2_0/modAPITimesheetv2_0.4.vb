@@ -122,7 +122,7 @@ Partial Public Module modAPITimesheetv2_0
             If StaffList.Items(StaffListCount).WasTerminatedBefore(StoreInto.StartDate.AddDays(-7)) Then Continue For
             If StaffDetail.Contains(StaffList.Items(StaffListCount).Mongo_Id) = False Then Continue For
 
-            TempStaffDetail = StaffDetail.Item(StaffList.Items(StaffListCount).Mongo_Id)
+            TempStaffDetail = StaffDetail(StaffList.Items(StaffListCount).Mongo_Id)
             If FASTER Then
                 StoreInto.StaffDetail.Add(APIClone(Of StaffDetailListItem)(TempStaffDetail))
             Else
@@ -144,7 +144,7 @@ Partial Public Module modAPITimesheetv2_0
         For StaffListCount = 0 To StaffList.Count - 1
             If StaffList.Item(StaffListCount).WasTerminatedBefore(StoreInto.StartDate.AddDays(-7)) Then Continue For
             If StaffDetail.Contains(StaffList.Item(StaffListCount).Code) = False Then Continue For
-            TempStaffDetail = StaffDetail.Item(StaffList.Item(StaffListCount).Code)
+            TempStaffDetail = StaffDetail(StaffList.Item(StaffListCount).Code)
             If FASTER Then
                 StoreInto.StaffDetail.Add(APIClone(Of StaffDetailListItem)(TempStaffDetail))
             Else

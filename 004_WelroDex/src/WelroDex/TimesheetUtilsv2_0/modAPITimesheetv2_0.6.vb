@@ -103,7 +103,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
 
             Dim ExCodes As New SortedList(Of String, ObsaTo.Core.StaffListItem) 'StaffCode,Name
             For z = 0 To StaffList.Items.Count - 1
-                Dim TheStaffLi As String = StaffList.Items(z).AccessCode
+                Dim TheStaffLi As String = StaffList.Items(z).Code
                 ' If two staff items share an AccessCode, the first one in the list is used.
                 If Not ExCodes.ContainsKey(TheStaffLi) Then
                     ExCodes.Add(TheStaffLi, StaffList.Items(z))
@@ -132,10 +132,10 @@ Namespace WelroDex.TimesheetUtilsv2_0
                     If Not ExCodelist.Contains(TheCode) Then
                         If ExCodes.ContainsKey(TheCode) Then
                             Dim csLI As ObsaTo.Core.StaffListItem = ExCodes(TheCode)
-                            Dim CurrentDepartment As String = csLI.GetDefaultDeptCode(SiteCode, SiteDepts)
+                            Dim CurrentDepartment As String = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(csLI, SiteCode, SiteDepts)
                             For j = 0 To ColInds.Keys.Count - 1
                                 Dim colYIND As Integer = ColInds.Keys(j)
-                                Dim Amount As Single = csLI.GetPayAmount(ColInds(colYIND))
+                                Dim Amount As Single = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultAllows(csLI, ColInds(colYIND))
                                 ' The new value only goes into this staff member's shift when it
                                 ' is on the start date. A first shift on any later day gives -1,
                                 ' which adds a separate shift on the start date.
@@ -281,7 +281,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
 
                 ' The request is processed while Form shows a progress window. A result of Nothing
                 ' returns False without a message.
-                Dim passaThru As TimesheetListRequest = CType(_comodLockForm.DoProcess(Form, AddressOf InvokeSaveContextOne, ret, "", "", False, ReEnableControlsOnSuccess, False), TimesheetListRequest)
+                Dim passaThru As TimesheetListRequest = CType(_comodLockForm.DoProcess(Form, AddressOf LoadTimesheetAudit, ret, "", "", False, ReEnableControlsOnSuccess, False), TimesheetListRequest)
 
                 If passaThru Is Nothing Then Return False
                 ' A request that was not saved shows its Note to the user. outAuditList is only

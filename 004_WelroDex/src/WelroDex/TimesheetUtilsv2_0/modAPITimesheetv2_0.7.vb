@@ -16,7 +16,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
 
             ' The two empty strings and the False flags are the same in every call in this module.
             ' Only ReEnableControlsOnSuccess comes from the caller.
-            outMarkAccrualsProcessedFromCentral = DoProcess(Form, AddressOf Proc_MarkAccrualsProcessedFromCentral,
+            outMarkAccrualsProcessedFromCentral = DoProcess(Form, AddressOf MarkAccrualsProcessed,
                                                       inMarkAccrualsProcessedFromCentral, "", "", False, ReEnableControlsOnSuccess, False)
             ' A Nothing result returns False without showing any message here. The service's
             ' CopyReason is shown only when a request comes back with IsEnabled False.
@@ -45,7 +45,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             inList.Title = SiteName
             inList.TimesheetType = Type
             inList.Owner = BridaToAPIv2_0
-            outList = DoProcess(Form, AddressOf Proc_List, inList, "", "", False, ReEnableControlsOnSuccess, False)
+            outList = DoProcess(Form, AddressOf LoadTimesheets, inList, "", "", False, ReEnableControlsOnSuccess, False)
             If outList Is Nothing Then
                 Return False
             ElseIf outList.IsSaved Then
@@ -67,11 +67,11 @@ Namespace WelroDex.TimesheetUtilsv2_0
             Dim inListStatus As New TimesheetStatusRequest With {
                 .Warnings = SiteNames,
                 .TimesheetType = Type,
-                .ForEndDate = ForEndDate,
+                .StatusDate = ForEndDate,
                 .Owner = BridaToAPIv2_0
             }
 
-            Dim outListStatus As TimesheetStatusRequest = DoProcess(Form, AddressOf Proc_ListStatus, inListStatus, "", "", False, ReEnableControlsOnSuccess, False)
+            Dim outListStatus As TimesheetStatusRequest = DoProcess(Form, AddressOf LoadTimesheetStatus, inListStatus, "", "", False, ReEnableControlsOnSuccess, False)
             If outListStatus Is Nothing Then
                 Return False
             ElseIf outListStatus.IsLocked Then
@@ -98,7 +98,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             inRead.PeriodEnd = EndDate
             inRead.TimesheetType = Type
             inRead.Site = BridaToAPIv2_0
-            outRead = DoProcess(Form, AddressOf Proc_Read, inRead, "", "", False, ReEnableControlsOnSuccess, False)
+            outRead = DoProcess(Form, AddressOf LoadTimesheetsWithShifts, inRead, "", "", False, ReEnableControlsOnSuccess, False)
             If outRead Is Nothing Then
                 Return False
             ElseIf outRead.IsEnabled Then
@@ -129,7 +129,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             inRead.PeriodEnd = EndDate
             inRead.TimesheetType = Type
             inRead.Site = BridaToAPIv2_0
-            outRead = DoProcess(Form, AddressOf Proc_ReadPreSubmit, inRead, "", "", False, ReEnableControlsOnSuccess, False)
+            outRead = DoProcess(Form, AddressOf LoadPreSubmitTimesheets, inRead, "", "", False, ReEnableControlsOnSuccess, False)
             If outRead Is Nothing Then
                 Return False
             ElseIf outRead.IsEnabled Then
@@ -157,7 +157,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ' No PeriodEnd is sent, so this lookup is keyed by site, type and start date only.
             inReadExisting.TimesheetType = Type
             inReadExisting.Site = BridaToAPIv2_0
-            outReadExisting = DoProcess(Form, AddressOf Proc_ReadExisting, inReadExisting, "", "", False, ReEnableControlsOnSuccess, False)
+            outReadExisting = DoProcess(Form, AddressOf LoadExistingTimesheet, inReadExisting, "", "", False, ReEnableControlsOnSuccess, False)
             If outReadExisting Is Nothing Then
                 Return False
             ElseIf outReadExisting.IsEnabled Then
@@ -188,7 +188,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             inReadShiftsOnlyForPayroll.PeriodEnd = EndDate
             ' Unlike ReadShiftsOnly, no TimesheetType is set on this request.
             inReadShiftsOnlyForPayroll.Site = BridaToAPIv2_0
-            outReadShiftsOnlyForPayroll = DoProcess(Form, AddressOf Proc_ReadShiftsOnlyForPayroll, inReadShiftsOnlyForPayroll,
+            outReadShiftsOnlyForPayroll = DoProcess(Form, AddressOf LoadPayrollShifts, inReadShiftsOnlyForPayroll,
                                                     "", "", False, ReEnableControlsOnSuccess, False)
             If outReadShiftsOnlyForPayroll Is Nothing Then
                 Return False
@@ -211,7 +211,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             inreadShiftsOnly.PeriodEnd = EndDate
             inreadShiftsOnly.TimesheetType = type
             inreadShiftsOnly.Site = BridaToAPIv2_0
-            outreadShiftsOnly = DoProcess(Form, AddressOf Proc_ReadShiftsOnly, inreadShiftsOnly, "", "", False, ReEnableControlsOnSuccess, False)
+            outreadShiftsOnly = DoProcess(Form, AddressOf LoadShifts, inreadShiftsOnly, "", "", False, ReEnableControlsOnSuccess, False)
             If outreadShiftsOnly Is Nothing Then
                 Return False
             ElseIf outreadShiftsOnly.IsEnabled Then

@@ -119,10 +119,10 @@ Partial Public Module modAPITimesheetv2_0
 
         ' NADays is indexed by the weekday counted from the site's starting weekday, not by the
         ' raw day offset.
-        If GroupToUse.Roles(RoleIndex).NADays(DayHandling.GetWeekDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, StartDateDayIndex)) Then
+        If GroupToUse.Roles(RoleIndex).NADays(_comodMain.ConvertDayIndexToMondayBasedDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, StartDateDayIndex)) Then
             'Not Applicable on this day of the week
             Return False
-        ElseIf GroupToUse.Roles(RoleIndex).NADays(DayHandling.GetWeekDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, EndDateDayIndex)) Then
+        ElseIf GroupToUse.Roles(RoleIndex).NADays(_comodMain.ConvertDayIndexToMondayBasedDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, EndDateDayIndex)) Then
             'Not Applicable on this day of the week
             Return False
         End If
@@ -161,7 +161,7 @@ Partial Public Module modAPITimesheetv2_0
             End If
         End With
 
-        Dim ProcessResult As TimesheetRequest = DirectCast(_comodLockForm.DoProcess(Form, AddressOf InvokeCopyContextSeven, ProcessToHandle, "", "", False, ReEnableControlsOnSuccess, False), TimesheetRequest)
+        Dim ProcessResult As TimesheetRequest = DirectCast(_comodLockForm.DoProcess(Form, AddressOf SaveTimesheet, ProcessToHandle, "", "", False, ReEnableControlsOnSuccess, False), TimesheetRequest)
         ' A Nothing result returns False without showing any message.
         If ProcessResult Is Nothing Then
             Return False
@@ -218,7 +218,7 @@ Partial Public Module modAPITimesheetv2_0
             .Site = _comodMain.BridaToAPIv2_0
         End With
         ' No period, source or refresh is set, so no local copies are refreshed.
-        Dim ProcessResult As TimesheetRequest = DirectCast(_comodLockForm.DoProcess(Form, AddressOf InvokeCopyContextEight, ProcessToHandle, "", "", False, ReEnableControlsOnSuccess, False), TimesheetRequest)
+        Dim ProcessResult As TimesheetRequest = DirectCast(_comodLockForm.DoProcess(Form, AddressOf ReplaceTimesheetData, ProcessToHandle, "", "", False, ReEnableControlsOnSuccess, False), TimesheetRequest)
         If ProcessResult Is Nothing Then
             Return False
         End If
@@ -239,7 +239,7 @@ Partial Public Module modAPITimesheetv2_0
             .Owner = WL
         End With
         ' Runs with no owner form. On failure outAuditList is left untouched.
-        Dim ProcessResult As TimesheetListRequest = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf InvokeSaveContextThree, ProcessToHandle, "", "", False, True, False), TimesheetListRequest)
+        Dim ProcessResult As TimesheetListRequest = DirectCast(_comodLockForm.DoProcess(Nothing, AddressOf LoadTimesheetAudit, ProcessToHandle, "", "", False, True, False), TimesheetListRequest)
         ' outError is only set when the request returns a result. A Nothing result leaves it
         ' unchanged.
         If ProcessResult Is Nothing Then

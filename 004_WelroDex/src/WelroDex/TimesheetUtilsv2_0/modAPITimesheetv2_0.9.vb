@@ -23,7 +23,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ' _DoReadShiftsOnly does the work on ThisProc through the shared progress form, and
             ' the outcome is read back from the returned request.
             Dim ThisResult As TimesheetRequest = _comodLockForm.DoProcess(Nothing, _
-                                                    New _comodLockForm.delRoutineToCall(AddressOf _DoReadShiftsOnly), _
+                                                    New _comodLockForm.delRoutineToCall(AddressOf LoadShifts), _
                                                     ThisProc, "", "", False, True, False)
             ' A Nothing result returns False without setting outError, so callers must not assume
             ' the error text was filled in. The same holds for every wrapper in this module.
@@ -49,7 +49,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ThisProc.PeriodStart = StartDate
             ThisProc.PeriodEnd = EndDate
             Dim ThisResult As TimesheetRequest = _comodLockForm.DoProcess(Nothing, _
-                                                    New _comodLockForm.delRoutineToCall(AddressOf _DoReadShiftsOnlyForPayroll), _
+                                                    New _comodLockForm.delRoutineToCall(AddressOf LoadPayrollShifts), _
                                                     ThisProc, "", "", False, True, False)
             If ThisResult Is Nothing Then Return False
             If ThisResult.IsEnabled = True Then
@@ -72,7 +72,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ThisProc.PeriodStart = StartDate
             ThisProc.PeriodEnd = EndDate
             Dim Result As TimesheetRequest = _comodLockForm.DoProcess(Nothing, _
-                                                     New _comodLockForm.delRoutineToCall(AddressOf _DoRead), _
+                                                     New _comodLockForm.delRoutineToCall(AddressOf LoadTimesheetsWithShifts), _
                                                      ThisProc, "", "", False, True, False)
             If Result Is Nothing Then Return False
             If Result.IsEnabled = False Then
@@ -97,7 +97,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ThisProc.PeriodStart = StartDate
             ThisProc.PeriodEnd = EndDate
             Dim Result As TimesheetRequest = _comodLockForm.DoProcess(Nothing, _
-                                                     New _comodLockForm.delRoutineToCall(AddressOf _DoReadPreSubmit), _
+                                                     New _comodLockForm.delRoutineToCall(AddressOf LoadPreSubmitTimesheets), _
                                                      ThisProc, "", "", False, True, False)
             If Result Is Nothing Then Return False
             If Result.IsEnabled = False Then
@@ -120,7 +120,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ThisProc.TimesheetType = Type
             ThisProc.PeriodStart = StartDate
             Dim Result As TimesheetRequest = _comodLockForm.DoProcess(Nothing, _
-                                                     New _comodLockForm.delRoutineToCall(AddressOf _DoReadExisting), _
+                                                     New _comodLockForm.delRoutineToCall(AddressOf LoadExistingTimesheet), _
                                                      ThisProc, "", "", False, True, False)
             If Result Is Nothing Then Return False
             If Result.IsEnabled = False Then
@@ -145,7 +145,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ThisProc.CopyTitle = SiteName
             ThisProc.PeriodStart = StartDate
             Dim Result As TimesheetRequest = _comodLockForm.DoProcess(Nothing, _
-                                                     New _comodLockForm.delRoutineToCall(AddressOf _DoMarkAccrualsProcessedFromCentral), _
+                                                     New _comodLockForm.delRoutineToCall(AddressOf MarkAccrualsProcessed), _
                                                      ThisProc, "", "", False, True, False)
             If Result Is Nothing Then Return False
             If Result.IsEnabled = False Then
@@ -170,7 +170,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ThisProc.TimesheetType = Type
             ThisProc.Title = SiteName
             Result = _comodLockForm.DoProcess(Nothing, _
-                               New _comodLockForm.delRoutineToCall(AddressOf _DoListTimesheets), _
+                               New _comodLockForm.delRoutineToCall(AddressOf LoadTimesheets), _
                                ThisProc, "", "", False, True, False)
             If Result Is Nothing Then Return False
             ' For list requests, the success flag is IsSaved and the failure message is in Note.
@@ -190,10 +190,10 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ' status lists.
             ThisProc.Warnings = SiteNames
             ThisProc.TimesheetType = Type
-            ThisProc.ForEndDate = ForEndDate
+            ThisProc.StatusDate = ForEndDate
             ThisProc.Owner = WL
             Dim ThisResult As TimesheetStatusRequest = _comodLockForm.DoProcess(Nothing, _
-                                                          New _comodLockForm.delRoutineToCall(AddressOf _DoListTimesheetStatuses), _
+                                                          New _comodLockForm.delRoutineToCall(AddressOf LoadTimesheetStatus), _
                                                           ThisProc, "", "", False, True, False)
             If ThisResult Is Nothing Then Return False
             ' For status requests, success is IsLocked = True and the failure message is in

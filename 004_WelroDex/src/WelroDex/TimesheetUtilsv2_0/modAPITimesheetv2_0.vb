@@ -55,7 +55,7 @@ Partial Public Module modAPITimesheetv2_0
         Dim Ret1 As TimesheetStatusRequest
 
         Ret1 = New TimesheetStatusRequest
-        Ret1.IsLocked = Request.Owner.CheckTimesheetStatus(Request.Warnings, Request.TimesheetType, Request.Code, Ret1.Statuses, Ret1.Reason)
+        Ret1.IsLocked = Request.Owner.CheckTimesheetStatus(Request.Warnings, Request.TimesheetType, Request.StatusDate, Ret1.Statuses, Ret1.Reason)
 
         Return Ret1
 

@@ -25,12 +25,12 @@ Namespace WelroDex.UserSettingsUtilsv2_0
                 .StoreID.Value = GlobalPOSSettings.POSInterfaceSettings.storeID
                 .Type = GlobalPOSSettings.POSInterfaceSettings.PosInterfaceType
 
-                .Username = GlobalPOSSettings.POSInterfaceSettings.Credentials
+                .Username = GlobalPOSSettings.POSInterfaceSettings.Credentials.Username
                 ' Credentials must be a clPOSInterfaceCredentials; any other type makes this cast
                 ' throw, and Nothing makes the Password read throw.
                 .Password = CType(GlobalPOSSettings.POSInterfaceSettings.Credentials, POSSalesSettings.clPOSInterfaceCredentials).Password
 
-                .DefDept = GlobalPOSSettings.POSInterfaceSettings.PosUnitDepartmentMapping.Default_Dept
+                .DefDept = GlobalPOSSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC
                 For i As Long = 0 To GlobalPOSSettings.POSInterfaceSettings.PosUnitDepartmentMapping.PosUnits_By_Dept_Or_CC.Count - 1
                     Dim DeptKey As String = GlobalPOSSettings.POSInterfaceSettings.PosUnitDepartmentMapping.PosUnits_By_Dept_Or_CC.Keys(i)
                     Dim V As List(Of String) = GlobalPOSSettings.POSInterfaceSettings.PosUnitDepartmentMapping.PosUnits_By_Dept_Or_CC(DeptKey)

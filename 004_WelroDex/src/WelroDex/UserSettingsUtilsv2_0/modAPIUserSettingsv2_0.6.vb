@@ -16,11 +16,11 @@ Namespace WelroDex.UserSettingsUtilsv2_0
             ' other text, such as "1" or "yes", gives False. A stored value of Nothing makes
             ' ToString throw.
             With swapSettings
-                .Enabled = (wlSettings.AutoEmailShiftSwapRequests.ToString.ToUpper = "TRUE")
-                .UseDisplayName = (wlSettings.UseCloudSiteNameInEmailsForShiftSwap.ToString.ToUpper = "TRUE")
+                .Enabled = (wlSettings.EnableShiftSwapForStaff.ToString.ToUpper = "TRUE")
+                .UseDisplayName = (wlSettings.UseDisplayNameOnly.ToString.ToUpper = "TRUE")
                 .UpdateRoster = (wlSettings.UpdateRosterOnShiftSwap.ToString.ToUpper = "TRUE")
                 ' The email and push targets are copied as text, with no trimming or checking.
-                .EmailRequestTo = wlSettings.ShiftSwapRequestsEmailTo.ToString
+                .EmailRequestTo = wlSettings.EmailSwapRequestTo.ToString
                 .PushRequestTo = wlSettings.PushSwapRequestsTo.ToString
             End With
         End Sub
@@ -45,7 +45,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
 
             ' This is the same API call that ReadWithMappings uses. The mappings it returns are
             ' ignored here.
-            Dim retval As ProcessResult = DoProcess(Form, AddressOf cls_Parent.processReadWithMappingsApiCall, cslArgs, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Dim retval As ProcessResult = DoProcess(Form, AddressOf LoadUserSettingsAndMappings, cslArgs, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
             If retval Is Nothing Then
                 'Invalid Inputs
@@ -110,7 +110,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
 
             ' The last argument is fixed at False, so writes have no option to suppress error
             ' messages.
-            Dim retval As SettingsExportState = DoProcess(Form, AddressOf cls_Parent.processWriteApiCall, cslArgs, , , , ReEnableControlsOnSuccess, False)
+            Dim retval As SettingsExportState = DoProcess(Form, AddressOf SaveUserSettings, cslArgs, "", "", False, ReEnableControlsOnSuccess, False)
 
             If retval Is Nothing Then
                 'Invalid Inputs
@@ -163,7 +163,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
             args.Core = BridaToAPIv2_0
 
             'Do process
-            Dim cslArgs As ProcessResult = DoProcess(Form, AddressOf cls_Parent.processListApiCall, args, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Dim cslArgs As ProcessResult = DoProcess(Form, AddressOf LoadUserSettingsByKey, args, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
             If cslArgs Is Nothing Then
                 Return False
@@ -216,7 +216,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
             cslArgs.Name = SiteName
             cslArgs.Core = BridaToAPIv2_0
 
-            Dim retval As ProcessResult = DoProcess(Form, AddressOf cls_Parent.processReadWithMappingsApiCall, cslArgs, , , , ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Dim retval As ProcessResult = DoProcess(Form, AddressOf LoadUserSettingsAndMappings, cslArgs, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
             If retval Is Nothing Then
                 'Invalid Inputs
@@ -269,7 +269,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
 
             ' Passing Nothing as the form means no form is locked, so callers handle their own
             ' locking. This method shows no message itself, and errors come back through outError.
-            Dim retval As ProcessResult = DoProcess(Nothing, AddressOf cls_Parent.processReadWithMappingsApiCall, cslArgs, , , , True, False)
+            Dim retval As ProcessResult = DoProcess(Nothing, AddressOf LoadUserSettingsAndMappings, cslArgs, "", "", False, True, False)
 
             If retval Is Nothing Then
                 'Invalid Inputs
@@ -320,7 +320,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
             args.Core = WL
 
             'Do process
-            Dim cslArgs As ProcessResult = DoProcess(Nothing, AddressOf cls_Parent.processListApiCall, args, , , , True, False)
+            Dim cslArgs As ProcessResult = DoProcess(Nothing, AddressOf LoadUserSettingsByKey, args, "", "", False, True, False)
 
             If cslArgs Is Nothing Then
                 Return False
@@ -357,7 +357,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
             cslArgs.Name = SiteName
             cslArgs.Core = WL
 
-            Dim retval As ProcessResult = DoProcess(Nothing, AddressOf cls_Parent.processReadWithMappingsApiCall, cslArgs, , , , True, False)
+            Dim retval As ProcessResult = DoProcess(Nothing, AddressOf LoadUserSettingsAndMappings, cslArgs, "", "", False, True, False)
 
             If retval Is Nothing Then
                 'Invalid Inputs

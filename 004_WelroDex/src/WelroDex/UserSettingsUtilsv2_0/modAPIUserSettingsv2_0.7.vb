@@ -24,7 +24,7 @@ Partial Public Module modAPIUserSettingsv2_0
         Dim a As Integer
         Dim Cancelled As Boolean = False
         tmpCredParams = CType(DoProcess(Nothing,
-                                  AddressOf InvokeClose,
+                                  AddressOf SaveUserSettings,
                                   tempCredParams,
                                   "",
                                   "",

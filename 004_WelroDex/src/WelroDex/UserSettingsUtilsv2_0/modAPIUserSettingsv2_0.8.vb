@@ -15,7 +15,7 @@ Partial Public Module modAPIUserSettingsv2_0
         ''' <summary>
         ''' Starts as Nothing; assign a list before adding settings to write.
         ''' </summary>
-        Public ListOfSettings2write As List(Of UserSettings)
+        Public UserSettingsList As List(Of UserSettings)
         Public Mappings As Mappings
         ''' <summary>
         ''' These three lists start empty rather than Nothing, so callers can add to them straight

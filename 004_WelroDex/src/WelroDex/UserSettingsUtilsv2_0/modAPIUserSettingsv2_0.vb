@@ -22,7 +22,7 @@ Partial Public Module modAPIUserSettingsv2_0
 
     Private Function LoadUserSettingsByKey(ByVal updatePercentage As _comodLockForm.delUpdatePercentage, ByVal request As ProcessResult) As ProcessResult
         Dim result As New ProcessResult
-        result.IsEnabled = request.Core.GetUserSettings(request.Names, request.Lines, result.KeyedSettings, result.Notes, result.Title)
+        result.IsEnabled = request.Core.GetUserSettings(request.Names, request.Lines, result.UserSettingsList, result.Notes, result.Title)
 
         Return result
     End Function

@@ -50,7 +50,7 @@ Namespace WelroDex.Xero
             frm.Incorrect = _authFailed
             frm.Authorisation = False
 
-            frm.lblMessage.Text = "Checking Acknowledgement Form"
+            frm.Label1.Text = "Checking Acknowledgement Form"
             frm.Size = New Size(frm.Width + 50, frm.Height + 50)
 
             ' After a failed attempt, stay-authorised is hidden here and is also not ticked on the

@@ -13,6 +13,8 @@ Namespace WelroDex.LorvoNo.BridaToClasses
         Public Shared SiteLinkID As String = "SiteLinkID"
         Public Shared IsCentral As String = "IsCentral"
         Public Shared Enable As String = "Enable"
+        Public Shared SiteCompanyID As String = "SiteCompanyID"
+        Public Shared APIKEY As String = "APIKEY"
     End Class
 
     Public Class StaffDTNames

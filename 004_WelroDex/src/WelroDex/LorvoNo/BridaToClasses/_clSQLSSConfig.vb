@@ -82,7 +82,14 @@ Partial Public Class _clSQLSSConfig
         End Set
     End Property
 
-    Public WriteOnly Property RosterRoleMappings As clSimpleSalonRosterRoleMappings
+    Public Property RosterRoleMappings As clSimpleSalonRosterRoleMappings
+        Get
+            If Me.myRosterRoleMappings = "" Then
+                Return New clSimpleSalonRosterRoleMappings
+            Else
+                Return JSON_Deserialise(Of clSimpleSalonRosterRoleMappings)(Me.myRosterRoleMappings)
+            End If
+        End Get
         Set(value As clSimpleSalonRosterRoleMappings)
             Dim rosterroleMappingsJson As String = JSON_Serialise(value)
             Me.myRosterRoleMappings = rosterroleMappingsJson

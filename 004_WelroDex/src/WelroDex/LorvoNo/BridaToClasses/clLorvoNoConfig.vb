@@ -616,7 +616,7 @@ Public Class clLorvoNoConfig
                                        Return sortKey1.CompareTo(sortKey2)
                                    End Function)
 
-        For Each l_Site As clSimpleSalonSiteMappings.clSiteMapping In SiteMappings.Items()
+        For Each l_Site As clSimpleSalonSiteMappings.clSiteMapping In SiteMappings.Items
             If Not l_Site.SiteEnabled Then Continue For
 
             If l_Site.SiteCompanyID = "" Then
@@ -830,7 +830,7 @@ Public Class clLorvoNoConfig
         ' Top-level sites have CentralSiteCode "Self". This entry lets the PayrollSitename lookup
         ' below find a value for them instead of throwing.
         SiteSitenames.Add("Self", "Dummy")
-        For Each l_siteMap As clSimpleSalonSiteMappings.clSiteMapping In SiteMappings.Items()
+        For Each l_siteMap As clSimpleSalonSiteMappings.clSiteMapping In SiteMappings.Items
             ' SortedList.Add throws on a repeated key, so two central mappings must not share a
             ' Sitecode.
             If l_siteMap.IsCentral Then SiteSitenames.Add(l_siteMap.Sitecode, l_siteMap.Sitename)
@@ -955,7 +955,7 @@ Public Class clLorvoNoConfig
     Public Function _GetDatatableForSSoperators(Optional ByVal LoadMappedCodes As Boolean = True) As DataTable
         Dim Siteitems As New SortedList(Of String, String)
         Siteitems.Add("Self", "Dummy")
-        For Each l_siteMap As clSimpleSalonSiteMappings.clSiteMapping In SiteMappings.Items()
+        For Each l_siteMap As clSimpleSalonSiteMappings.clSiteMapping In SiteMappings.Items
             If l_siteMap.IsCentral Then Siteitems.Add(l_siteMap.Sitecode, l_siteMap.Sitename)
         Next
 

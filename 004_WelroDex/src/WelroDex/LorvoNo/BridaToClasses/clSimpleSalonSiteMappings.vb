@@ -19,6 +19,8 @@ Public Class clSimpleSalonSiteMappings
         End Function
         Public APIKey As String = "" 'rfid api key store here temporarily un till we have a formal api database for the cloud
         Public APISecret As String = ""
+        Public Sub New()
+        End Sub
         Public Sub New(ByVal DR As System.Data.DataRow)
             Dim U As New Utils
             SiteLinkID = U.DBValue(DR(SiteDTNames.SiteLinkID))
@@ -156,7 +158,7 @@ Public Class clSimpleSalonSiteMappings
         Next
 
     End Sub
-    Default Public Property SiteCodeMapping_fromSiteCode(ByVal SiteCode As String) As clSiteMapping
+    Default Public Property Item(ByVal SiteCode As String) As clSiteMapping
         Get
             Dim foundAt As Integer
             Do

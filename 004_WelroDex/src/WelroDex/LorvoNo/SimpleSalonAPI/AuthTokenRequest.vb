@@ -20,7 +20,7 @@ Public Class AuthTokenRequest
 
     Public Function TOJSON() As String
 
-        Return (New Utils).JSON_Serialise(Me)
+        Return JSONUtils.JSON_Serialise(Me)
     End Function
 
     ''' <summary>

@@ -123,7 +123,7 @@ Module modAPITemplate
         mParam.SiteName = SiteName
         mParam.TemplateName = TemplateName
         ' UI overloads use the module's shared API instance, not one supplied by the caller.
-        mParam.WageLochApi = WageLochAPIv2_0
+        mParam.WageLochApi = _comodMain.BridaToAPIv2_0
 
         Dim mReturn As TemplateCallResult = DoProcess(Form, AddressOf GetAuditProcess, mParam, "", "", False, ReEnableControlsOnSuccess, False)
 
@@ -199,7 +199,7 @@ Module modAPITemplate
 
         Dim mParam As New TemplateRequest
         mParam.SiteName = SiteName
-        mParam.WageLochApi = WageLochAPIv2_0
+        mParam.WageLochApi = _comodMain.BridaToAPIv2_0
 
         Dim mReturn As TemplateCallResult = DoProcess(Form, AddressOf ListProcess, mParam, "", "", False, ReEnableControlsOnSuccess, False)
 
@@ -268,7 +268,7 @@ Module modAPITemplate
         Dim mParam As New TemplateRequest
         mParam.SiteName = SiteName
         mParam.TemplateName = TemplateName
-        mParam.WageLochApi = WageLochAPIv2_0
+        mParam.WageLochApi = _comodMain.BridaToAPIv2_0
 
         Dim mReturn As DeleteResult = DoProcess(Form, AddressOf DeleteProcess, mParam, "", "", False, ReEnableControlsOnSuccess, False)
 
@@ -382,7 +382,7 @@ Module modAPITemplate
         mParam.StartDate = StartDate
         mParam.EndDate = EndDate
         mParam.TemplateName = Name
-        mParam.WageLochApi = WageLochAPIv2_0
+        mParam.WageLochApi = _comodMain.BridaToAPIv2_0
 
         Dim mReturn As ReadResult = DoProcess(Form, AddressOf ReadProcess, mParam, "", "", False, ReEnableControlsOnSuccess, False)
 
@@ -559,7 +559,7 @@ Module modAPITemplate
         mParam.TemplateName = Name
         mParam.OriginalRoster = OrigTemplate
         mParam.UpdatedRoster = ChangedTemplate
-        mParam.WageLochApi = WageLochAPIv2_0
+        mParam.WageLochApi = _comodMain.BridaToAPIv2_0
 
         'Store the Pay Group once again in case anything changed
         ModAPIRosterv2_0.StoreStaffPayGroupsAndInBudgetColumns(mParam.UpdatedRoster, stfUse, _comodFiles.Groups.At(Now()))

@@ -13,6 +13,7 @@ Public Module modAPIStaffListItem
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function IsTerminated(ByVal StaffListItem As ObsaTo.Core.StaffListItem) As Boolean
         ' Termination counts only when the date is strictly before today, by the local clock.
         ' Staff whose termination date is today still count as active, and an unset date means
@@ -28,6 +29,7 @@ Public Module modAPIStaffListItem
     ''' Time parts are ignored, and a termination on BeforeDate itself is not before it. An unset
     ''' termination date gives False.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function WasTerminatedBefore(ByVal StaffListItem As ObsaTo.Core.StaffListItem, ByVal BeforeDate As Date) As Boolean
         If StaffListItem.TerminationDate.Set Then
             Return (StaffListItem.TerminationDate.Value.Date < BeforeDate.Date)
