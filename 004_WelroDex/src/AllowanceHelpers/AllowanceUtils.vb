@@ -7,6 +7,12 @@ Namespace AllowanceHelpers
 ''' </summary>
 Module AllowanceUtils
     ''' <summary>
+    ''' An on/off value left blank, and what it is stored as: off.
+    ''' </summary>
+    Private Const ONOFF_BLANK As String = ""
+    Private Const ONOFF_BLANK_SET As String = "0"
+
+    ''' <summary>
     ''' A Nothing list gives an empty list. Only OptId and Val are carried across.
     ''' </summary>
     Public Function CloneLibraryInputsToRecords(inputs As List(Of OptAllowance.Input)) As List(Of WelroDex.clOptAllowance.Input)

@@ -9,6 +9,7 @@ Namespace BridaToStaffLinkSync
             Dim result As Boolean
             Try
                 Dim api As New ObsaTo.Core(StringTable.StringTable.GetMessageText(637264), StringTable.StringTable.GetMessageText(637348), 0, False, "")
+                api.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
                 With siteStaffLink
                     Dim link As New ObsaTo.Core.SiteStaffLink()
                     link.SiteCode = .LinkedSiteCode

@@ -20,6 +20,19 @@ Public NotInheritable Class ControlLayout
         ctl.Invalidate(True)
     End Sub
 
+    Public Shared Sub SuspendLayout(ByVal ctl As Control)
+        SuspendDrawing(ctl)
+    End Sub
+
+    ''' <summary>
+    ''' Lays the control out again with what it now holds and redraws it.
+    ''' </summary>
+    Public Shared Sub Apply(ByVal ctl As Control)
+        If ctl Is Nothing Then Exit Sub
+        ctl.PerformLayout()
+        ctl.Invalidate(True)
+    End Sub
+
     Public Shared Sub BeginUpdate(ByVal ctl As Control)
         SuspendDrawing(ctl)
     End Sub

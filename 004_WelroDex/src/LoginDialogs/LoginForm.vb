@@ -10,6 +10,16 @@ Class LoginForm
     Public Sub New(ByVal pbDoLogin As Boolean, ByVal pbAllowSiteSwitch As Boolean, ByVal pbRememberLogin As Boolean)
         MyBase.New(pbDoLogin, pbAllowSiteSwitch, pbRememberLogin)
         InitializeComponent()
+        ' As in frmNewLookSetupMachine: the login's handlers follow each control to its restyled one.
+        AppSettings.ControlHelpers.ReplaceControl(btnOK, nbtDone)
+        AppSettings.ControlHelpers.ReplaceControl(btnCancel, nbtCancel)
+        AppSettings.ControlHelpers.ReplaceControl(cboUsername, ncoUsername)
+        AppSettings.ControlHelpers.ReplaceControl(txtPassword, ntbPassword)
+        AppSettings.ControlHelpers.ReplaceControl(lnkForgot, nllForgotPassword)
+        AppSettings.ControlHelpers.ReplaceControl(chkTSAutoAuth, nckTSAuthAuth)
+        AppSettings.ControlHelpers.ReplaceControl(cboAction, ncoAction)
+        AppSettings.ControlHelpers.ReplaceControl(lblUsername, NewlblUsername)
+        AppSettings.ControlHelpers.ReplaceControl(Label2, NewLabel3)
     End Sub
 
     Private Sub LoginForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

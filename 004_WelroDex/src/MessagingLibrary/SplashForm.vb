@@ -73,6 +73,7 @@ Friend Class SplashForm
         LocOpts = LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(locationOptions, gCurrentLoginSettings)
 
         BridaToAPIv2_0 = New ObsaTo.Core(AppCredentials.APIKey, AppCredentials.APISecret, 0, Cloud.Session.modSession.DisableChangesToDataOnServer, "")
+        BridaToAPIv2_0.SetRoutingServer(gbTestingMode, gsApiServer)
         Cloud.Session.modSession.ForceLoginDetails("", AppCredentials.Username, "", True)
 
         ' Skip the upgrade check when the marker file is present or when debugging.

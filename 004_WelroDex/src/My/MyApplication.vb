@@ -28,7 +28,7 @@ Partial Friend Class MyApplication
         If ControlHelpers.CaptureInProgress Then
             Me.MainForm = My.Forms.frmNewLookMain
         Else
-            Me.MainForm = My.Forms.frmMain
+            Me.MainForm = My.Forms.RosterForm
         End If
     End Sub
 
@@ -69,6 +69,7 @@ Partial Friend Class MyApplication
             ServicePointManager.SecurityProtocol = ServicePointManager.SecurityProtocol Or SecurityProtocolType.Tls12
         Catch ex As Exception
         End Try
+        _comodMain.gsApiServer = If(Environment.GetEnvironmentVariable("WELRODEX_API_SERVER"), "")
 
         If _comodMain.UpgradeProcessIsRunning(My.Application.Info.AssemblyName) Then
             MessageBoxCompat.ShowMessage(Nothing, "", MsgBoxStyle.OkOnly, Nothing)
@@ -76,8 +77,8 @@ Partial Friend Class MyApplication
         End If
 
         Try
-            ' If this conversion throws, startup stops after a message.
-            Dim dTest As Date = CDate("")
+            ' If this conversion throws, startup stops after a message: dates are read day first.
+            Dim dTest As Date = CDate("31/12/2000")
         Catch ex As Exception
             MessageBoxCompat.ShowMessage(Nothing, "", MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
@@ -124,7 +125,7 @@ Partial Friend Class MyApplication
         Loop
 
         If Not RosterHelpers.SessionSource._proceedToApp Then
-            My.Forms.frmSplash = Nothing
+            RosterHelpers.SessionSource = Nothing
             Exit Sub
         End If
 

@@ -17,6 +17,11 @@ Partial Public Class ClockOnRoleReport
     Enum eReportType
         LeaveReport
         RoleReport
+        ' The report's own checks name the leave report clockon (booked leave, leave roles,
+        ' "_reportType = 0"), so it stands for the same value.
+        clockon = LeaveReport
+        Summary = 2
+        BY_DAY = 3
     End Enum
 
     ''' <summary>Joins the parts of a BuildKey key.</summary>

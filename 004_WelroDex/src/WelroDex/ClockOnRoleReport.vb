@@ -222,5 +222,70 @@ Partial Public Class ClockOnRoleReport
     Friend Shared Function GetLeaveStaffCode(ByVal leaveDate As Object) As Object
         Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getStaffCode
     End Function
+
+    Friend Shared Function GetSiteIndex(ByVal access As Object, ByVal siteName As Object) As Integer
+        Return DirectCast(access, Global.WelroDex.clAccess).IndexOfSite(CStr(siteName))
+    End Function
+
+    Friend Shared Function GetStartDatePicker(ByVal frm As Object) As Object
+        Return DirectCast(frm, ClockOnRoleReport).dtpStartDate
+    End Function
+
+    Friend Shared Function GetEndDatePicker(ByVal frm As Object) As Object
+        Return DirectCast(frm, ClockOnRoleReport).dtpEndDate
+    End Function
+
+    Friend Shared Function CreateDataRow(ByVal table As Object) As Object
+        Return DirectCast(table, DataTable).NewRow()
+    End Function
+
+    Friend Shared Sub SetDataRowField(ByVal row As Object, ByVal column As Object, ByVal value As Object)
+        DirectCast(row, DataRow)(CStr(column)) = value
+    End Sub
+
+    Friend Shared Function SelectTableRows(ByVal table As Object, ByVal filter As Object, ByVal sort As Object) As Object
+        Return DirectCast(table, DataTable).Select(CStr(filter), CStr(sort))
+    End Function
+
+    Friend Shared Sub SortStringList(ByVal list As Object)
+        DirectCast(list, List(Of String)).Sort()
+    End Sub
+
+    Friend Shared Sub RemoveSplitAt(ByVal splits As Object, ByVal index As Integer)
+        DirectCast(splits, List(Of clRoster.clSplit)).RemoveAt(index)
+    End Sub
+
+    ''' <summary>Nothing counts as empty, as with VB's = "" comparison.</summary>
+    Friend Shared Function IsEmptyText(ByVal text As Object) As Boolean
+        Return String.IsNullOrEmpty(CStr(text))
+    End Function
+
+    ''' <summary>
+    ''' The leading number of a text, as Val reads it: "25" and "25:30" both give 25, a text
+    ''' with no leading digits gives 0.
+    ''' </summary>
+    Friend Shared Function ParseNumber(ByVal text As Object) As Double
+        Return Conversion.Val(CStr(text))
+    End Function
+
+    Friend Shared Function GetDateDifference(ByVal interval As DateInterval, ByVal first As Date, ByVal second As Date, ByVal dayOfWeek As FirstDayOfWeek, ByVal weekOfYear As FirstWeekOfYear) As Long
+        Return DateDiff(interval, first, second, dayOfWeek, weekOfYear)
+    End Function
+
+    Friend Shared Function GetLeaveMinutes(ByVal leaveDate As Object) As Integer
+        Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getMinutes
+    End Function
+
+    Friend Shared Function GetLeaveShiftData(ByVal leaveDate As Object) As Object
+        Return DirectCast(leaveDate, Global.WelroDex.clsLeaveDates.clsLeaveDate).getLeaveShiftStruct
+    End Function
+
+    Friend Shared Function ReplaceText(ByVal text As Object, ByVal oldValue As Object, ByVal newValue As Object, ByVal start As Integer, ByVal count As Integer, ByVal compare As CompareMethod) As Object
+        Return Replace(CStr(text), CStr(oldValue), CStr(newValue), start, count, compare)
+    End Function
+
+    Friend Shared Function IsLeaveBookingEnabled() As Boolean
+        Return _comodMain.gLeaveBookingEnabled()
+    End Function
 End Class
 End Namespace

@@ -168,5 +168,28 @@ Partial Public Class RetroRoster
         SplitContOuter.Panel2Collapsed = True
     End Sub
 
+    ''' <summary>
+    ''' Colours the three cells of one shift (start, end, hours) with the legend style of its
+    ''' department or role. The styles are made in InitLegendGrid on the week-1 grid, named by
+    ''' the department prefix (702408) or the role prefix (702416) and the name; another grid
+    ''' gets its own copy of the style on first use. A name with no legend style leaves the cells
+    ''' as they are. Unless Overwrite is set, a cell that already carries a style keeps it, so
+    ''' the role (applied first) wins over the department.
+    ''' </summary>
+    Private Sub AddDepartmentOrRole(ByVal Kind As String, ByVal WhichGrid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal StaffCode As String, ByVal Name As String, ByVal Row As Integer, ByVal ColumnFind As Integer, ByVal Overwrite As Boolean)
+        Dim prefix As String = If(Kind = "Department", StringResources2.StringTable.GetMessageText(702408), StringResources2.StringTable.GetMessageText(702416))
+        Dim styleName As String = prefix & Name
+        Dim style As C1.Win.C1FlexGrid.CellStyle = WhichGrid.Styles(styleName)
+        If style Is Nothing Then
+            Dim legendStyle As C1.Win.C1FlexGrid.CellStyle = grdWeek1.Styles(styleName)
+            If legendStyle Is Nothing Then Exit Sub
+            style = WhichGrid.Styles.Add(styleName, legendStyle)
+        End If
+        For col As Integer = ColumnFind To Math.Min(ColumnFind + 2, WhichGrid.Cols.Count - 1)
+            If Overwrite OrElse WhichGrid.GetCellStyle(Row, col) Is Nothing Then
+                WhichGrid.SetCellStyle(Row, col, style)
+            End If
+        Next
+    End Sub
 End Class
 End Namespace

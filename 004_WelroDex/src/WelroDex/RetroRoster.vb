@@ -136,6 +136,96 @@ Partial Public Class RetroRoster
     Friend Shared Sub SetFixedRows(ByVal rows As Object, ByVal value As Integer)
         DirectCast(rows, C1.Win.C1FlexGrid.RowCollection).Fixed = value
     End Sub
+
+    Friend Shared Function GetDeptCombo(ByVal target As Object) As Object
+        Return DirectCast(target, RetroRoster).cmbDepts
+    End Function
+
+    Friend Shared Sub ClearToolStripItems(ByVal items As Object)
+        DirectCast(items, ToolStripItemCollection).Clear()
+    End Sub
+
+    Friend Shared Sub SetSelectedComboIndex(ByVal combo As Object, ByVal index As Integer)
+        DirectCast(combo, ComboBox).SelectedIndex = index
+    End Sub
+
+    Friend Shared Function CountGroupColours(ByVal colours As Object) As Integer
+        Return DirectCast(colours, System.Collections.ICollection).Count
+    End Function
+
+    Friend Shared Function CountDeptColours(ByVal colours As Object) As Integer
+        Return DirectCast(colours, System.Collections.ICollection).Count
+    End Function
+
+    Friend Shared Sub ApplyCellStyle(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal style As Object)
+        DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).SetCellStyle(row, col, DirectCast(style, C1.Win.C1FlexGrid.CellStyle))
+    End Sub
+
+    Friend Shared Function AddCellStyle(ByVal styles As Object, ByVal name As Object, ByVal basedOn As Object) As Object
+        Return DirectCast(styles, C1.Win.C1FlexGrid.CellStyleCollection).Add(CStr(name), DirectCast(basedOn, C1.Win.C1FlexGrid.CellStyle))
+    End Function
+
+    Friend Shared Function FindCellStyle(ByVal styles As Object, ByVal name As Object) As Object
+        Return DirectCast(styles, C1.Win.C1FlexGrid.CellStyleCollection)(CStr(name))
+    End Function
+
+    Friend Shared Sub AutoSizeGridColumns(ByVal grid As Object)
+        DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).AutoSizeCols()
+    End Sub
+
+    Friend Shared Sub SetCrossThreadCheck(ByVal value As Boolean)
+        Control.CheckForIllegalCrossThreadCalls = value
+    End Sub
+
+    Friend Shared Function LateGetProperty(ByVal instance As Object, ByVal type As Type, ByVal memberName As String, ByVal arguments As Object(), ByVal argumentNames As String(), ByVal typeArguments As Type(), ByVal copyBack As Boolean()) As Object
+        Return Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateGet(instance, type, memberName, arguments, argumentNames, typeArguments, copyBack)
+    End Function
+
+    Friend Shared Function GetMenuSourceControl(ByVal menu As Object) As Object
+        Return DirectCast(menu, ContextMenuStrip).SourceControl
+    End Function
+
+    Friend Shared Function GetItemParent(ByVal item As Object) As Object
+        If item Is Nothing Then Return Nothing
+        Return DirectCast(item, ToolStripItem).GetCurrentParent()
+    End Function
+
+    Friend Shared Function GetCurrentRow(ByVal grid As Object) As Integer
+        Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).Row
+    End Function
+
+    Friend Shared Function GetCurrentColumn(ByVal grid As Object) As Integer
+        Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).Col
+    End Function
+
+    Friend Shared Function FindRowByText(ByVal grid As Object, ByVal text As Object, ByVal rowStart As Integer, ByVal col As Integer, ByVal caseSensitive As Boolean, ByVal fullMatch As Boolean, ByVal wrap As Boolean) As Integer
+        Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).FindRow(CStr(text), rowStart, col, caseSensitive, fullMatch, wrap)
+    End Function
+
+    Friend Shared Function FindColumnByName(ByVal cols As Object, ByVal name As Object) As Object
+        Return DirectCast(cols, C1.Win.C1FlexGrid.ColumnCollection)(CStr(name))
+    End Function
+
+    Friend Shared Function ConvertToBool(ByVal value As Object) As Boolean
+        Return CBool(value)
+    End Function
+
+    Friend Shared Function ConvertToInt(ByVal value As Object) As Integer
+        Return CInt(value)
+    End Function
+
+    Friend Shared Function GetRowAt(ByVal rows As Object, ByVal index As Integer) As Object
+        Return DirectCast(rows, C1.Win.C1FlexGrid.RowCollection)(index)
+    End Function
+
+    Friend Shared Function BuildPrintableRoster(ByVal startDate As Date, ByVal roster As Object) As clRoster
+        Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
+    End Function
+
+    ''' <summary>The title of a numbered message, read from the hidden string table.</summary>
+    Friend Shared Function GetMsgTitle(ByVal id As Integer) As String
+        Return StringTable.StringTable.GetMessageText(id)
+    End Function
 End Class
 
 End Namespace

@@ -41,6 +41,21 @@ Partial Public Class RosterStrip
         Public Department As String
         Public Role As String
         Public IsClockIn As Boolean
+
+        Public Sub New(ByVal Offset As Integer, ByVal Modified As Boolean, ByVal IsMobile As Boolean, ByVal IsMobileManual As Boolean, ByVal GPSx As Single, ByVal GPSy As Single, ByVal MobileTimeDiffMins As Integer, ByVal Time As clTime, ByVal MobileManualLocation As String, ByVal Department As String, ByVal Role As String, ByVal IsClockIn As Boolean)
+            Me.Offset = Offset
+            Me.Modified = Modified
+            Me.IsMobile = IsMobile
+            Me.IsMobileManual = IsMobileManual
+            Me.GPSx = GPSx
+            Me.GPSy = GPSy
+            Me.MobileTimeDiffMins = MobileTimeDiffMins
+            Me.Time = Time
+            Me.MobileManualLocation = MobileManualLocation
+            Me.Department = Department
+            Me.Role = Role
+            Me.IsClockIn = IsClockIn
+        End Sub
     End Class
 
     Public Class clSetTimes

@@ -124,6 +124,11 @@ Partial Public Class Utils
         Private _columnIndex As Integer
         Private _sortOrder As SortOrder
 
+        Public Sub New(ByVal ColumnIndex As Integer, ByVal SortOrder As SortOrder)
+            _columnIndex = ColumnIndex
+            _sortOrder = SortOrder
+        End Sub
+
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer _
             Implements IComparer.Compare
             ' Get the ListViewItems.

@@ -278,9 +278,7 @@ Partial Public Module _comodMain
                                                    Email2,
                                                    "")
 
-        If gbTestingMode Then
-            SwitchToTestServer(BridaToAPIv2_0)
-        End If
+        BridaToAPIv2_0.SetRoutingServer(gbTestingMode, gsApiServer)
 
         _comodFiles.AppCredentials.Username = LoginUsername
         _comodFiles.AppCredentials.APIKey = LoginAPIKey

@@ -47,6 +47,8 @@ Partial Public Module _comodMain
     Public gbAllowMax24HoursMFAToken As Boolean = False
 
     Public gbTestingMode As Boolean = False
+    ' The API server (host:port) every Core is routed to, from WELRODEX_API_SERVER at start; empty keeps the built-in one.
+    Public gsApiServer As String = ""
 
     Private _lastSubmitted As clSubmitted
     Private _lastRefreshTime As DateTime

@@ -9,6 +9,20 @@ Partial Public Class clAddClockTimes
 	Private IgnoreAndOutsOnDifferentDays As Boolean
 	Private LateShiftThreshold As Core.Time
 
+	''' <summary>
+	''' The site's week start (0 for Monday) and business hours, the hours after which a clock-on
+	''' is taken as never clocked off (0 for 14), and whether an early clock-in before the cut-off
+	''' belongs to the end of the previous day.
+	''' </summary>
+	Public Sub New(ByVal startingWeekDayIndex As Integer, ByVal businessStartTime As Core.Time, ByVal businessEndTime As Core.Time, ByVal assumeForgotClockOffAfterHours As Integer, ByVal putEarlyClockInAtEndOfPreviousDay As Boolean, ByVal earlyClockInCutOff As Core.Time)
+		BuddyRatesWeekStartDay = startingWeekDayIndex
+		ClockInDefaultStartTime = businessStartTime
+		ClockOutDefaultEndTime = businessEndTime
+		MaxShiftHours = assumeForgotClockOffAfterHours
+		IgnoreAndOutsOnDifferentDays = putEarlyClockInAtEndOfPreviousDay
+		LateShiftThreshold = earlyClockInCutOff
+	End Sub
+
 	Partial Public Class ClockDetails
 		''' <summary>
 		''' Marks the week for upload. It is set when a time is added and when resequencing changes
@@ -24,6 +38,14 @@ Partial Public Class clAddClockTimes
 			touched = False
 			Me.clockTimes = clockTimes
 			weekStartDate = clockTimes.WeekStartDate
+		End Sub
+
+		''' <summary>A week read from the server: its start, the times as read and the copy to change.</summary>
+		Public Sub New(ByVal weekStartDate As DateTime, ByVal origClockTimes As Core.ClockTimes, ByVal clockTimesToChange As Core.ClockTimes)
+			touched = False
+			Me.weekStartDate = weekStartDate
+			API_OrigClockTimes = origClockTimes
+			API_ClockTimesToChange = clockTimesToChange
 		End Sub
 	End Class
 

@@ -409,6 +409,11 @@ DoSort:
         Private _ByFirstName As Boolean
         Private _Staff As clStaff
 
+        Public Sub New(ByVal Staff As clStaff, ByVal ByFirstName As Boolean)
+            _Staff = Staff
+            _ByFirstName = ByFirstName
+        End Sub
+
         Function Compare(ByVal x As Entry, ByVal y As Entry) As Integer Implements IComparer(Of Entry).Compare
 
             '=============================================================================================================

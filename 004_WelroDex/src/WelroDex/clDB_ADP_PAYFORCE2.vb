@@ -11,6 +11,12 @@ Partial Public Class clDB_ADP_PAYFORCE
             Partial Public Class PayGroup2
                 Public LeaveName As String
                 Public Records As List(Of TimesheetRecord)
+
+                ''' <summary>A group of one record: the pay category's hours for the job on the date.</summary>
+                Public Sub New(ColumnName As String, Job As String, PayCategory As String, GroupHours As Single, TimesheetDate As Date, Kind As String)
+                    LeaveName = ColumnName
+                    Records = New List(Of TimesheetRecord) From {New TimesheetRecord(PayCategory, Job, GroupHours, TimesheetDate, Kind)}
+                End Sub
             End Class
             Public Class TimesheetRecord
                 Public Value, Reference As String

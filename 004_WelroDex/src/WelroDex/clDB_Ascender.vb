@@ -23,6 +23,13 @@ Partial Public Class clDB_Ascender
       Lines = New List(Of PayLine)
     End Sub
 
+    ''' <summary>A total under the key PayCode (the site the hours are reallocated from) holding its first line.</summary>
+    Public Sub New(ByVal PayCode As String, ByVal codeText As String, ByVal lineHours As Double, ByVal lineAmount As Double, ByVal leave As Boolean, ByVal startAt As Date, ByVal endAt As Date, ByVal TimeSheetStartDate As Date, ByVal NumDays As Integer)
+      Me.New()
+      Me.PayCode = PayCode
+      AddOrMergeLine(codeText, lineHours, lineAmount, leave, startAt, endAt, TimeSheetStartDate, NumDays)
+    End Sub
+
     ''' <summary>
     ''' Holds Hours in minutes, not hours; Process divides by 60 only when it writes the line.
     ''' Non-leave codes always merge into the most recent line with the same code. If a merge leaves

@@ -32,6 +32,17 @@ Public Class clDB_Crystel_Payroll_CSV
                 Public Multiplier As Single
                 Public Rate As Single
 
+                Public Sub New(ByVal Department As String, ByVal Job As String, ByVal PayrollCategory As String, ByVal Allowance As String, ByVal LineDate As Date, ByVal Hours As Single, ByVal Multiplier As Single, ByVal Rate As Single)
+                    Me.Department = Department
+                    Me.Job = Job
+                    Me.PayrollCategory = PayrollCategory
+                    Me.Allowance = Allowance
+                    Me.Date = LineDate
+                    Me.Hours = Hours
+                    Me.Multiplier = Multiplier
+                    Me.Rate = Rate
+                End Sub
+
             End Class
 
             Public Sub New()

@@ -106,6 +106,12 @@ Public Class clDB_PaysOnline
 				Public [Date] As DateTime
 				Public Category As String
 				Public Hours As Single
+
+				Public Sub New(ByVal LineDate As DateTime, ByVal Category As String, ByVal Hours As Single)
+					Me.Date = LineDate
+					Me.Category = Category
+					Me.Hours = Hours
+				End Sub
 			End Class
 		End Class
 	End Class

@@ -453,6 +453,13 @@ Namespace WelroDex
         End Function
 
         ''' <summary>
+        ''' Adds a department that is already filled in.
+        ''' </summary>
+        Public Overloads Sub Add(ByVal Item As clDepartment)
+            MyBase.Add(Item)
+        End Sub
+
+        ''' <summary>
         ''' Returns the first department with this exact Name, or -1. Lookups by name therefore
         ''' always resolve to the earliest duplicate.
         ''' </summary>

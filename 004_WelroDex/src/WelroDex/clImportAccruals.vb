@@ -13,8 +13,18 @@ Public Class clImportAccruals
         Public GenericImport As clsGenericAccrImport
         Public APIBalances As ObsaTo.Core.SiteAccrualBalances
         Public APIEndDateOfLastTSProcessed As Date
+        ''' <summary>False where the site's own staff list is not used (central payroll bureau, or rostering by department).</summary>
+        Public UseSiteStaff As Boolean
 
         Private bCancel As Boolean
+
+        Public Sub New(ByVal PayGroupBatchID As String, ByVal SiteCode As String, ByVal UseSiteStaff As Boolean, ByVal TabsLocationId As String, ByVal PayGroupsForBatch As clGroups.clPayGroup)
+            Me.PayGroupBatchID = PayGroupBatchID
+            Me.SiteCode = SiteCode
+            Me.UseSiteStaff = UseSiteStaff
+            Me.TabsLocationId = TabsLocationId
+            Me.PayGroupsForBatch = PayGroupsForBatch
+        End Sub
 
         ''' <summary>
         ''' Fills APIBalances, APIEndDateOfLastTSProcessed, StaffList and SiteGarviDexSettings from
@@ -95,11 +105,21 @@ Public Class clImportAccruals
             Me.Surname = surname
             Me.Accrual = New List(Of clsAccrualStructure)
         End Sub
+        ''' <summary>An employee with a first accrual.</summary>
+        Public Sub New(staffID As String, firstName As String, surname As String, accrualCode As String, dateAccrued As Date, hours As Double)
+            Me.New(staffID, firstName, surname)
+            Me.Accrual.Add(New clsAccrualStructure(accrualCode, dateAccrued, hours))
+        End Sub
         Partial Public Class clsAccrualStructure
             Public AccrualCode As String
             Public DateAccrued As Date
             Public Hours As Double
             Public Sub New()
+            End Sub
+            Public Sub New(accrualCode As String, dateAccrued As Date, hours As Double)
+                Me.AccrualCode = accrualCode
+                Me.DateAccrued = dateAccrued
+                Me.Hours = hours
             End Sub
         End Class
     End Class

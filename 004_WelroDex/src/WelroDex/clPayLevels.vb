@@ -218,6 +218,11 @@ Namespace WelroDex
         MyBase.Add(L)
         Return L
     End Function
+
+    ''' <summary>Adds a level that is already filled in.</summary>
+    Public Sub Add(ByVal Item As clLevel)
+        MyBase.Add(Item)
+    End Sub
 #End Region
 End Class
 End Namespace

@@ -50,6 +50,7 @@ Public Class clRGJobCosting
 
         Public Sub New()
             siteBridaToAPIUse = New Core("", "", 0, False, "")
+            siteBridaToAPIUse.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
             siteNames = ""
             siteTimesheets = New List(Of Core.Timesheet)
             siteRosters = New List(Of Core.Roster)

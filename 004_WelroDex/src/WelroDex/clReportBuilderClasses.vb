@@ -50,6 +50,17 @@ Partial Public Class clReportBuilderClasses
 
         Private CurrentObject As Object
         Private DataUtils As Utils
+
+        ''' <summary>The data source SourceID of the site ForSiteCode, with empty field lists.</summary>
+        Public Sub New(ByVal ForSiteCode As String, ByVal SourceID As enumWhichDataSource)
+            Me.ForSiteCode = ForSiteCode
+            Me.SourceID = SourceID
+            DataUtils = New Utils
+            AllowedFields = New clUnSortedList(Of enumWhichDataSource, List(Of String))
+            HideFields = New clUnSortedList(Of enumWhichDataSource, List(Of String))
+            SystemFields = New clUnSortedList(Of enumWhichDataSource, List(Of String))
+            ObjectTypeList = New clUnSortedList(Of String, Type)
+        End Sub
         Public Function TempSerialiseObj(sourceObject As Object) As DataSet
             Return DataUtils.MakeDTFromObject(sourceObject)
         End Function

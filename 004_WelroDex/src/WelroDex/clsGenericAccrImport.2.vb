@@ -42,6 +42,31 @@ Partial Public Class clsGenericAccrImport
 
 #End Region
 
+    ''' <summary>
+    ''' An import of the given file: its format (FormatName tells a text file's delimiter), the
+    ''' payroll, the staff to match, the column mapping, the date the balances take effect, the pay
+    ''' group batch and the site imported for.
+    ''' </summary>
+    Public Sub New(ByVal FormatType As eFormatType, ByVal FilePath As String, ByVal FormatName As String, ByVal PayrollFormat As enmPayrollFormat, ByVal Staff As clStaff, ByVal Mapping As clsFileMapping, ByVal EffectiveFrom As DateTime, ByVal PayGroupBatch As String, ByVal SiteCode As String, ByVal GlobalSettings As clGlobalSettings)
+        _formatType = FormatType
+        _filePath = FilePath
+        _formatName = FormatName
+        _payrollFormat = PayrollFormat
+        StaffList = Staff
+        fileMapping = Mapping
+        EffectiveFromDate = EffectiveFrom
+        PayGroupBatchCode = PayGroupBatch
+        SiteCodeForImport = SiteCode
+        mGlobalSettings = GlobalSettings
+        GarviDexSettings = _comodFiles.GarviDex
+        _textSanitizer = New Utils
+        _accrualRowIndex = New SortedList(Of String, Integer)
+        AccrualInfo = New SortedList(Of String, List(Of clsGenericAccrualInfo))
+        ErrorList = New List(Of String)
+        DataContainer = New C1.Win.C1FlexGrid.C1FlexGrid
+        _importState = New ImportState(Staff, GarviDexSettings)
+    End Sub
+
 #Region "Properites"
 
     Public Property FileExportDate As DateTime

@@ -293,9 +293,7 @@ Partial Public Class clsSiteFiles
     Private Function CreateCoreApi(apiKey As String, apiSecret As String) As ObsaTo.Core
         Dim api As New ObsaTo.Core(False, apiKey, apiSecret, 0, True, "")
         ' In testing mode every API object built here is routed to the testing server.
-        If _comodMain.gbTestingMode Then
-            RouteToTestingServer4(api)
-        End If
+        api.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
         Return api
     End Function
 

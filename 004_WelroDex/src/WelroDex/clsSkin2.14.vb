@@ -19,6 +19,10 @@ Partial Public Class clsSkin2
         Public Sub New()
             ThemeEnum = ethemeColors.NoTheme
         End Sub
+
+        Public Sub New(ByVal ThemeColor As ethemeColors)
+            ThemeEnum = ThemeColor
+        End Sub
     End Class
 
     <Serializable()>
@@ -26,6 +30,11 @@ Partial Public Class clsSkin2
         Partial Public Class clRangeOverRides
             Public IsSet As Boolean
             Public UseColor As Color
+
+            ''' <summary>No override.</summary>
+            Public Sub New()
+                Me.New(Color.Transparent)
+            End Sub
 
             Public Sub New(ByVal WhichColor As Color)
                 ' Transparent is the marker for no override, so it can never be chosen as an
@@ -200,6 +209,10 @@ Partial Public Class clsSkin2
     Partial Private Class SkinRenderer
         Inherits Windows.Forms.ToolStripProfessionalRenderer
         Private _ownerTheme As clTheme
+
+        Public Sub New(ByVal OwnerTheme As clTheme)
+            _ownerTheme = OwnerTheme
+        End Sub
         ''' <summary>
         ''' Left empty so that no border is drawn around tool strips.
         ''' </summary>

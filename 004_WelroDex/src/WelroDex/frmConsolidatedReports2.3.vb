@@ -2,6 +2,16 @@ Namespace WelroDex
 Partial Public Class frmConsolidatedReports2
     Inherits Form
 
+    ''' <summary>
+    ''' The menu reports, one per line ("id name", a tab, then the rest), kept with the report
+    ''' numbers in the program's resources; without the list, no line.
+    ''' </summary>
+    Private ReadOnly Property MenuOptions As String
+        Get
+            Return If(AppResources.ImageResources.ResourceManager.GetString("MenuOptions"), "")
+        End Get
+    End Property
+
     Private Sub ConfigureReportVisibility(sender As Object, e As EventArgs)
         If Me.DesignMode Then Exit Sub
 

@@ -173,6 +173,22 @@ Partial Public Class frmConsolidatedReports2
 #Region " frmConsolidated - connect to panels for SAM and SUP - add custom reports "
 
     '2019.07.03 - adds custom reports
+    ''' <summary>
+    ''' Forwards a click on a recent-report entry to the report's own menu item. Each entry gets
+    ''' its own relay, made from the previous one.
+    ''' </summary>
+    Private NotInheritable Class ClickRelay
+        Friend _menuItem As ToolStripMenuItem
+
+        Friend Sub New(ByVal Previous As ClickRelay)
+            If Previous IsNot Nothing Then _menuItem = Previous._menuItem
+        End Sub
+
+        Friend Sub RaiseMenuClick(ByVal sender As Object, ByVal e As EventArgs)
+            If _menuItem IsNot Nothing Then _menuItem.PerformClick()
+        End Sub
+    End Class
+
     Public Sub AddCustomReports()
 
         Dim cstReportsList As New clCustomReportsList
@@ -190,7 +206,7 @@ Partial Public Class frmConsolidatedReports2
             curSiteCode = _comodFiles.Access.PureAPIMasqueradingAs
         End If
 
-        cstReportsList.ReadCustomReportsForUser2(curSiteCode)
+        cstReportsList.ReadCustomReportsForUser(curSiteCode)
 
         Try
 

@@ -200,12 +200,12 @@ Partial Public Class frmConsolidatedReports2
             Dim TheSkin As New clsSkin2(Helpers2.SkinModule.ReadActiveColors(), (App.RosterHelpers.ShowInactive AndAlso Not WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer), False)
             TheSkin.SkinReports(Me, True, False, False)
         Else
-            Dim TheSkin As New clsSkin2(clsSkin2.ethemeColors.MainColorDefault, (App.RosterHelpers.ShowInactive AndAlso Not WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer), False)
+            Dim TheSkin As New clsSkin2(clsSkin2.ethemeColors.NoTheme, (App.RosterHelpers.ShowInactive AndAlso Not WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer), False)
             TheSkin.SkinReports(Me, True, False, False)
         End If
 
         LoadControls(Me)
-        RefreshReports2()
+        RefreshReports()
 
     End Sub
 

@@ -168,12 +168,23 @@ Partial Public Class frmConsolidatedReports2
         ControlsToCheck = Nothing
         Return False
     End Function
+    ' Stands in for the line breaks of the report numbers while they are split into lines.
+    Private Const SB_ELimiter As String = ChrW(30)
+
+    ''' <summary>
+    ''' Adds a report's search text under its menu id, where SearchwordInMenu looks for it.
+    ''' </summary>
+    Private Sub AddSearchWordFromMenuItem(ByVal MenuId As String, ByVal Words As String)
+        If Not _reportsByGroup.ContainsKey(MenuId) Then _reportsByGroup.Add(MenuId, New List(Of String))
+        _reportsByGroup(MenuId).Add(Words)
+    End Sub
+
     'Get Menu
     Sub AddSearchFromMenuItems()
         Dim menuKeySearch As New SortedList(Of String, String)
         ' Only lines with exactly two tab-separated fields are used. "R12" Tab "Pay summary" gives
         ' key "R12" and value "Pay summary", a line break, then "R12".
-        Dim rcs() As String = GetReportGenNumbers().Replace(vbCrLf, SB_ELimiter).Split(New String() {SB_ELimiter}, StringSplitOptions.RemoveEmptyEntries)
+        Dim rcs() As String = AppResources.ImageResources.ReportGenNumbers.Replace(vbCrLf, SB_ELimiter).Split(New String() {SB_ELimiter}, StringSplitOptions.RemoveEmptyEntries)
 
         For item = 0 To rcs.Count - 1
             If rcs(item).Split(ControlChars.Tab).Length <> 2 Then

@@ -113,9 +113,9 @@ Partial Public Class frmConsolidatedReports2
 
         Dim clList As New clCustomReportsList
 
-        Dim reportPath As String = _comodFiles.Access
+        Dim reportPath As String = _comodFiles.Access.UserName
 
-        ReadCustomReportsForUser2(clList, reportPath)
+        clList.ReadCustomReportsForUser(reportPath)
 
         ' Read late-bound, so any sender with a Tag property is accepted.
         Dim tagValue As Object = sender.Tag
@@ -129,7 +129,7 @@ Partial Public Class frmConsolidatedReports2
 
             Dim username As String = Cloud.Session.modSession.Username
 
-            Dim resp As Integer = clList.DoesFavouriteExist(CType(tagValue, clCustomReportsList.clCustomReport).CustomReportId)
+            Dim resp As Integer = clList.indexofCustomId(CType(tagValue, clCustomReportsList.clCustomReport).CustomReportId)
 
             ' A negative index means the report is not in the list, so nothing is removed or
             ' saved, but the menus are still refreshed.
@@ -210,13 +210,13 @@ Partial Public Class frmConsolidatedReports2
     Private Sub ShowRosterVsClockExceptions(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim x As New clsFormWrappers.frmRGExceptionsRosterVClock
         ' The report is chosen on the form before LoadForm receives it.
-        x.LoadReportInSameForm(frmRGExceptions.eReportType.RostervsClock)
+        x.ReportType = frmRGExceptions.eReportType.RostervsClock
         LoadForm(x)
     End Sub
 
     Private Sub ShowTimesheetCalculationExceptions(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim x As New clsFormWrappers.frmRGExceptionsClockVPays
-        x.LoadReportInSameForm(frmRGExceptions.eReportType.ClockvsPays)
+        x.ReportType = frmRGExceptions.eReportType.ClockvsPays
         LoadForm(x)
     End Sub
 
@@ -237,7 +237,7 @@ Partial Public Class frmConsolidatedReports2
 
     Private Sub OpenRosterBudgetByPayCategory(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim frm As New clsFormWrappers.frmRGRosterBudgetByPayCategory()
-        frm.ReportMode = frmRGMultiSiteTimeSheet.eViewMode.BudgetSummary
+        frm.Viewmode = frmRGMultiSiteTimeSheet.eViewMode.BudgetSummary
         LoadForm(frm)
     End Sub
 

@@ -41,5 +41,10 @@ Partial Class frmConsolidatedReports2
     Dim _reportsByGroup As SortedList(Of String, List(Of String))
 
     Private Shared _formInstance As frmConsolidatedReports2
+
+    Public Sub New()
+        InitializeComponent()
+        InitializeApplication()
+    End Sub
 End Class
 End Namespace

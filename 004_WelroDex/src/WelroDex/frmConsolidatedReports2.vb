@@ -553,5 +553,172 @@ Partial Public Class frmConsolidatedReports2
     Friend Shared Function GetControlsCollection(ByVal target As Object) As Object
         Return DirectCast(target, Control).Controls
     End Function
+
+    Friend Shared Function GetExitMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).ExitToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetFirstExitMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).ExitToolStripMenuItem1
+    End Function
+
+    Friend Shared Function GetClockTimesItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).ClockTimesToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetAvailabilityMenu(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).AvailabilityToolStripMenu
+    End Function
+
+    Friend Shared Function GetAccrualsMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).AccrualsC005ToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetStaffWithQualificationsMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).StaffWithQualificiationsC001bToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetTurnoverMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).TurnoverToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetGeneralMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).ToolStripMenuItem1
+    End Function
+
+    Friend Shared Function GetRosterMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).RosteToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetRosterVsPaysMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).RosterVsPaysC008ToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetClockTimesByDeptAndRoleMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).ClockTimesByDeptAndRoleC017ToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetSecondaryMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).ToolStripMenuItem2
+    End Function
+
+    Friend Shared Function GetSalesWagesMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).SalesWagesToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetSalesAndWagesMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).SalesAndWagesToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetSalesAndWagesGraphsReportMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).SalesAndWagesGraphsR005ToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetSalesAndWagesSecondaryMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).SalesAndWagesToolStripMenuItem1
+    End Function
+
+    Friend Shared Function GetSalesAndWagesGraphsMenuItem(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).SalesAndWagesGraphsToolStripMenuItem
+    End Function
+
+    Friend Shared Function GetCaptionLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmConsolidatedReports2).Label1
+    End Function
+
+    Friend Shared Sub SetExitMenuItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).ExitToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetLeaveReportItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).LeaveReportMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetTurnoverItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).TurnoverToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetFirstMenuItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).ToolStripMenuItem1 = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetRosteItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).RosteToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetRosterVsPaysItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).RosterVsPaysC008ToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetClockTimesByDeptAndRoleItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).ClockTimesByDeptAndRoleC017ToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetSecondMenuItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).ToolStripMenuItem2 = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetSalesWagesItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).SalesWagesToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetSalesAndWagesItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).SalesAndWagesToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetSalesWagesGraphsItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).SalesAndWagesGraphsR005ToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetSalesAndWagesGraphsItem(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).SalesAndWagesGraphsToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
+    End Sub
+
+    Friend Shared Sub SetToolTip2(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmConsolidatedReports2).mnuTT = DirectCast(value, ToolTip)
+    End Sub
+
+    Friend Shared Sub SuspendChildLayout(ByVal target As Object)
+        DirectCast(target, Control).SuspendLayout()
+    End Sub
+
+    Friend Shared Sub ResumeLayoutAfterUpdate(ByVal target As Object, ByVal performLayout As Boolean)
+        DirectCast(target, Control).ResumeLayout(performLayout)
+    End Sub
+
+    Friend Shared Sub SetToolStripImageScale(ByVal target As Object, ByVal value As Size)
+        DirectCast(target, ToolStrip).ImageScalingSize = value
+    End Sub
+
+    Friend Shared Sub AddToolStripItems(ByVal target As Object, ByVal value As ToolStripItem())
+        DirectCast(target, ToolStripItemCollection).AddRange(value)
+    End Sub
+
+    Friend Shared Sub SetMenuItemShowShortcutKeys(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, ToolStripMenuItem).ShowShortcutKeys = value
+    End Sub
+
+    Friend Shared Function HasUserPermission(ByVal target As Object, ByVal permission As enumUserPerm) As Boolean
+        Return DirectCast(target, clAccess.User).Permissions.HasFlag(permission)
+    End Function
+
+    Friend Shared Function CheckUserAllowed(ByVal target As Object, ByVal permission As enumUserPerm) As Boolean
+        Return DirectCast(target, clAccess).Allowed(permission)
+    End Function
+
+    Friend Shared Function IsUserAdmin2(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).IsAdmin()
+    End Function
+
+    Friend Shared Function PayGroupUsesAccruals(ByVal target As Object) As Boolean
+        Return DirectCast(target, clGroups.clPayGroup).UsesAccruals()
+    End Function
+
+    ''' <summary>
+    ''' The refresh command of the form (RefreshForm): the report menus are rebuilt.
+    ''' </summary>
+    Friend Shared Sub ShowBudgetSheetReport(ByVal target As Object)
+        DirectCast(target, frmConsolidatedReports2).RefreshMenus()
+    End Sub
 End Class
 End Namespace

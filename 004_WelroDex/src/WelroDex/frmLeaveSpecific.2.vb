@@ -74,7 +74,7 @@ Partial Public Class frmLeaveSpecific
                 requestTable = If(rowsFound.Length > 0, rowsFound.CopyToDataTable, Nothing)
 
                 If requestTable IsNot Nothing Then
-                    ImportLeaveRequestsToDates(requestTable, False, LeaveDates)
+                    modSportal.AddLeaveRequstsToLeaveDates(Me, requestTable, False, LeaveDates)
                     LeaveDates.Sort(AddressOf LeaveDateComparer.Instance.Compare)
 
                     ' The booker and the pay group name are taken from the first matching row
@@ -170,11 +170,11 @@ Partial Public Class frmLeaveSpecific
 
         PortalLeaveRequestId = RequestId
 
-        WeekendDates = _comodMain.Clone(Of clsLeaveDates)(FilterLeaveDatesByRange(_comodMain.gLeaveDates, Me.StartDate, Me.EndDate))
+        WeekendDates = _comodMain.Clone(Of clsLeaveDates)(_comodMain.gLeaveDates.MakeFilteredListByDateRange(Me.StartDate, Me.EndDate))
         LeaveDates = _comodMain.Clone(Of clsLeaveDates)(_comodMain.gLeaveDates.MakeFilteredListByDateRange(Me.StartDate,
                                                                                                            Me.EndDate))
         ' Covers from the current date up to the day before the start of this period.
-        SelectedLeaveDates = _comodMain.Clone(Of clsLeaveDates)(FilterLeaveDatesByRange(_comodMain.gLeaveDates, GetCurrentDateValue(), Me.StartDate.AddDays(-1)))
+        SelectedLeaveDates = _comodMain.Clone(Of clsLeaveDates)(_comodMain.gLeaveDates.MakeFilteredListByDateRange(GetCurrentDateValue(), Me.StartDate.AddDays(-1)))
 
         LastPayDate2 = Me.StartDate
 
@@ -287,6 +287,17 @@ Partial Public Class frmLeaveSpecific
 #End Region
 
 #End Region
+
+    ''' <summary>
+    ''' The order the leave days of a request are kept in: by date, earliest first.
+    ''' </summary>
+    Private NotInheritable Class LeaveDateComparer
+        Public Shared ReadOnly Instance As New LeaveDateComparer
+
+        Public Function Compare(ByVal x As clsLeaveDates.clsLeaveDate, ByVal y As clsLeaveDates.clsLeaveDate) As Integer
+            Return x.getDateOfLeave.CompareTo(y.getDateOfLeave)
+        End Function
+    End Class
 
 End Class
 End Namespace

@@ -51,7 +51,7 @@ Partial Public Class frmLeaveSpecific
                 RoleId = CStr(Me.grdLeaveInfo.Item(gRow, CStr(GetLookupValue(774632))))
                 PayRate = CSng(CDbl(Me.grdLeaveInfo.Item(gRow, StringTable.StringTable.GetMessageText(774650))))
                 grp = CType(Me.grdLeaveInfo.GetUserData(gRow, CStr(GetLookupValue(774632))), clGroups.clGroup)
-                staffPos = modOLD.GetStaffArrayPos(App.RosterHelpers.CurrentStaff, staffCode, True)
+                staffPos = App.RosterHelpers.CurrentStaff.IndexOf(staffCode, True)
                 ' The balance is rounded to the accrual decimal places first, so a value that
                 ' rounds to zero raises no warning.
                 If Math.Round(PayRate, _comodFiles.Groups.Current.RoundAccrualsToDP) < 0 Then
@@ -91,11 +91,11 @@ Partial Public Class frmLeaveSpecific
             ' range.
             If daysReduced + count > Me.LeaveRequests.Count - 1 Then Exit For
             newStartTime = Me.LeaveRequests(daysReduced + count).Date
-            If Me._rosterStrips(daysReduced).Count > 0 Then
+            If Me._rosterStrips(daysReduced).SplitCount > 0 Then
                 newPd = New clPeriod(CType(Me._rosterStrips(daysReduced).GetSplit(0), clPeriod).StartTime, Me._rosterStrips(daysReduced).GetSplit(0).EndTime)
                 newNewLeave = New modSubmitted.clShiftStruct(New clSubmitted.clPaidSplit(newPd, Me._rosterStrips(daysReduced).RoleType(0), Me._rosterStrips(daysReduced).Department(0), "", False, False, Nothing))
-                If Me._rosterStrips(daysReduced).Count > 1 Then
-                    For stripCol = 1 To Me._rosterStrips(daysReduced).Count - 1
+                If Me._rosterStrips(daysReduced).SplitCount > 1 Then
+                    For stripCol = 1 To Me._rosterStrips(daysReduced).SplitCount - 1
                         ' Later splits with no role are skipped. The first split is always used as
                         ' it stands.
                         If Me._rosterStrips(daysReduced).RoleType(stripCol) <> "" Then
@@ -215,7 +215,7 @@ Partial Public Class frmLeaveSpecific
 
             'add hours to header
             RowTotal = 0
-            lastSplit = Me._rosterStrips(loopDayCol).Count - 1
+            lastSplit = Me._rosterStrips(loopDayCol).SplitCount - 1
             For splitCount = 0 To lastSplit
                 ' Minutes become hours, so 90 minutes add 1.5.
                 RowTotal += CType(Me._rosterStrips(loopDayCol).GetSplit(splitCount), clPeriod).Minutes / 60

@@ -167,7 +167,7 @@ Partial Public Class frmLeaveSpecific
         RefreshAllDays()
         RefreshLeaveGrid()
         ConfigureScrollBar()
-        PrepareControlLayout(pnlleave)
+        ControlTools.ControlLayout.ResumeDrawing(pnlleave)
 
     End Sub
 
@@ -217,7 +217,7 @@ Partial Public Class frmLeaveSpecific
         Dim oErrorStyle As CellStyle
         Dim oWarningStyle As CellStyle
 
-        oGrid = Me.glbColumns
+        oGrid = Me.grdLeaveInfo
         With oGrid
             ' This clears any data rows, leaving one row. The first of the five columns is frozen
             ' and none are fixed.

@@ -35,7 +35,7 @@ Partial Public Class frmLeaveSpecific
         Dim groupAccrualUnits As Single
 
         oAccruals = New List(Of clAccruals.clAccrual)
-        existingUsername = CStr(cmbStaff.SelectedItem)
+        existingUsername = CStr(cboStaff.SelectedKey)
         staffMember = App.RosterHelpers.CurrentStaff
         siteName = _comodFiles.GarviDex.Sites(0).SiteName
         accrualDate = Now

@@ -13,7 +13,7 @@ Partial Public Class frmLorvoNoConfig
 #Region "Grid Clicks"
 
     Private Sub SyncStaffSelection(sender As Object, e As EventArgs)
-        If chkModify.Checked Then
+        If chkManualMatch.Checked Then
             If grdSSStaff.Col = grdSSStaff.Cols.IndexOf(BridaToClasses.StaffDTNames.Select) Then
                 grdSSStaff.Rows(grdSSStaff.Row)(BridaToClasses.StaffDTNames.Select) = grdSSStaff(grdSSStaff.Row, BridaToClasses.StaffDTNames.Select)
             End If
@@ -44,7 +44,7 @@ Partial Public Class frmLorvoNoConfig
         End If
         If tcMain.SelectedTab Is tpRoleMappings Then
             ' The roster type controls are built only once, while the grid holds no controls.
-            If grdRosterTypes.Controls.Count = 0 Then BuildRosterTypeControls(sender, Nothing)
+            If fpRosterTypes.Controls.Count = 0 Then BuildRosterTypeControls(sender, Nothing)
         End If
 
 
@@ -127,7 +127,7 @@ Partial Public Class frmLorvoNoConfig
 
             ' Unlike staff, a site with no existing mapping is not added; only sites already in
             ' SiteMappings are updated.
-            Dim dsiteMapping As clSimpleSalonSiteMappings.clSiteMapping = mSilkConfig.SiteMappings.Find(psiteCode)
+            Dim dsiteMapping As clSimpleSalonSiteMappings.clSiteMapping = mSilkConfig.SiteMappings(psiteCode)
 
             If dsiteMapping IsNot Nothing Then
                 Dim sitemapping As clSimpleSalonSiteMappings.clSiteMapping = dsiteMapping
@@ -164,7 +164,7 @@ Partial Public Class frmLorvoNoConfig
             Dim terminated As Boolean = CBool(thisrow.Item(BridaToClasses.StaffDTNames.Terminated))
             Dim siteCode As String = CStr(thisrow.Item(BridaToClasses.StaffDTNames.SiteCode))
 
-            Dim emapping As clSimpleSalonStaffMappings.clStaffMapping = mSilkConfig.StaffMappings.Find(staffcode)
+            Dim emapping As clSimpleSalonStaffMappings.clStaffMapping = mSilkConfig.StaffMappings.getMappingByStaffCode(staffcode)
             Dim fullname As String = CStr(thisrow.Item(BridaToClasses.StaffDTNames.FullName))
 
             ' A missing mapping is created only for staff who are not terminated; the new entry is

@@ -44,7 +44,7 @@ Partial Public Class frmLorvoNoConfig
     Private _breakRows As List(Of Row) = New List(Of Row)
     Private AUtils As Utils = New Utils()
     Private _isLoading As Boolean = False
-    Private _hiddenTabs As List(Of TabPage) = New TabPage() {tpDomeHostAccounts, tpSiteMapping, tpShiftHandling, tpBreaks}.ToList
+    Private _hiddenTabs As List(Of TabPage) = New TabPage() {tpDomeCredentials, tpSiteMapping, tpShiftHandling, tpBreaks}.ToList
 
     ''' <summary>
     ''' SiteLevel is kept in _isLoading and decides which tabs LoadSSConfig removes.
@@ -73,13 +73,13 @@ Partial Public Class frmLorvoNoConfig
 
         ' If nothing is read, the login boxes are blanked and the check boxes take the values of a
         ' fresh config object. The break controls keep their designer values.
-        If mSilkConfig.ReadSalonConfig(OrgName) Then
+        If mSilkConfig.ReadConfig(OrgName) Then
             Me.txtDomeCompanyID.Text = mSilkConfig.DomeCredentials.CompanyId
             Me.txtDomeUserId.Text = mSilkConfig.DomeCredentials.UserId
             Me.txtDomePassword.Text = mSilkConfig.DomeCredentials.Password
-            Me.chkCreateShiftForUnknownStaffasUnassignedShift.Checked = mSilkConfig.CreateUnknownOpsAsBlankShift
-            Me.chkIgnoreopsWithBlankNames.Checked = mSilkConfig.IgnoreBlankNameOps
-            chkKeepExistingShiftsforNonSimpleSalonOperators.Checked = mSilkConfig.AllowCleanOnSiteOpsInWL
+            Me.chkCreateShiftForUnknownStaffasUnassignedShift.Checked = mSilkConfig.CreateShiftForUnknownStaff
+            Me.chkIgnoreopsWithBlankNames.Checked = mSilkConfig.IgnoreBlankSSOperators
+            chkKeepExistingShiftsforNonSimpleSalonOperators.Checked = mSilkConfig.PreserveBridaToShiftsForUnknownOPS
             Me.nckInsertBreaks.Checked(False) = mSilkConfig.AutoBreak.IsSet
             ' NumericUpDown.Value throws when the value is outside Minimum..Maximum. A stored
             ' value that is too low or too high shows as Minimum.
@@ -99,9 +99,9 @@ Partial Public Class frmLorvoNoConfig
             Me.txtDomeCompanyID.Text = ""
             Me.txtDomeUserId.Text = ""
             Me.txtDomePassword.Text = ""
-            Me.chkCreateShiftForUnknownStaffasUnassignedShift.Checked = mSilkConfig.CreateUnknownOpsAsBlankShift
-            Me.chkIgnoreopsWithBlankNames.Checked = mSilkConfig.IgnoreBlankNameOps
-            chkKeepExistingShiftsforNonSimpleSalonOperators.Checked = mSilkConfig.AllowCleanOnSiteOpsInWL
+            Me.chkCreateShiftForUnknownStaffasUnassignedShift.Checked = mSilkConfig.CreateShiftForUnknownStaff
+            Me.chkIgnoreopsWithBlankNames.Checked = mSilkConfig.IgnoreBlankSSOperators
+            chkKeepExistingShiftsforNonSimpleSalonOperators.Checked = mSilkConfig.PreserveBridaToShiftsForUnknownOPS
 
             Me.LoadBridaToSites()
         End If
@@ -109,7 +109,7 @@ Partial Public Class frmLorvoNoConfig
         ' Tabs are removed only after every control is filled, so the hidden settings still hold
         ' the loaded values. At site level, only the site mapping and shift handling tabs stay.
         If _isLoading Then
-            tcMain.TabPages.Remove(tpDomeHostAccounts)
+            tcMain.TabPages.Remove(tpDomeCredentials)
             tcMain.TabPages.Remove(tpSiteChoice)
             tcMain.TabPages.Remove(tpBreaks)
         End If

@@ -36,7 +36,7 @@ Partial Public Class frmLorvoNoConfig
                     .Cols(BridaToClasses.StaffDTNames.StaffCode).Visible = False
                     .Cols(BridaToClasses.StaffDTNames.StaffLinkID).Visible = False
                 End If
-                .Cols(BridaToClasses.StaffDTNames.Terminated).Visible = chkIncludeTerminatedStaff.Checked
+                .Cols(BridaToClasses.StaffDTNames.Terminated).Visible = chkIncTerminatedStaff.Checked
 
                 'sort
                 For i As Integer = 0 To .Cols.Count - 1

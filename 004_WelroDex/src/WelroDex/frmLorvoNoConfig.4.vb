@@ -91,7 +91,7 @@ Partial Public Class frmLorvoNoConfig
 
     Public Sub LoadSiteGrid()
 
-        Dim dtSiteMappings As DataTable = mSilkConfig.SiteMappings
+        Dim dtSiteMappings As DataTable = mSilkConfig.SiteMappings.AsDatatable()
         Dim drSiteMappings() As DataRow
 
 #Region " Site Mapping Grid"
@@ -169,7 +169,7 @@ Partial Public Class frmLorvoNoConfig
             Me.grdSiteMappings.Rows.Count = 1
             Me.grdSSStaff.Rows.Count = 1
             Me.grdBridaToStaff.Rows.Count = 1
-            Me.grdRosterTypes.Controls.Clear()
+            Me.fpRosterTypes.Controls.Clear()
             LoadSSConfig()
         End Using
 

@@ -24,9 +24,9 @@ Partial Public Class frmLorvoNoConfig
                 Continue For
             End If
 
-            Dim silkSiteCompanyID As String = Me.grdSiteMappings(r, GridMappings_colDomeCompanyID).ToString
+            Dim silkSiteCompanyID As String = Me.grdSiteMappings(r, BridaToClasses.SiteDTNames.CompanyId).ToString
 
-            Dim wlSiteCode As String = CStr(Me.grdSiteMappings(r, GridMappings_colBridaToSiteKey))
+            Dim wlSiteCode As String = CStr(Me.grdSiteMappings(r, BridaToClasses.SiteDTNames.SiteCode))
 
             With mSilkConfig
                 ' Only sites already in the config are updated; a grid row with no matching
@@ -68,18 +68,18 @@ Partial Public Class frmLorvoNoConfig
             'Ensure that the config company code is set here
             .OrgName = Me.OrgName
 
-            .DomeCredentials.CompanyId = Me.txtCompanyID.Text.Trim
+            .DomeCredentials.CompanyId = Me.txtDomeCompanyID.Text.Trim
             .DomeCredentials.UserId = Me.txtDomeUserId.Text.Trim
-            .DomeCredentials.Password = Me.txtDomePwd.Text.Trim
-            .CreateShiftForUnknownStaffasUnassignedShift = Me.chkCreateShiftForUnknownStaffasUnassignedShift.Checked
-            .IgnoreShiftsWithBlankOPSNames = chkIgnoreopsWithBlankNames.Checked
-            .PreserveBridaToShiftsForUnknownOPS = Me.chkPreserveBridaToShiftsForUnknownOPS.Checked
+            .DomeCredentials.Password = Me.txtDomePassword.Text.Trim
+            .CreateShiftForUnknownStaff = Me.chkCreateShiftForUnknownStaffasUnassignedShift.Checked
+            .IgnoreBlankSSOperators = chkIgnoreopsWithBlankNames.Checked
+            .PreserveBridaToShiftsForUnknownOPS = Me.chkKeepExistingShiftsforNonSimpleSalonOperators.Checked
 
-            .AutoBreak.IsSet = Me.grpAutoBreak.Checked
+            .AutoBreak.IsSet = Me.nckInsertBreaks.Checked
             .AutoBreak.Mins = CInt(Me.nudBreakMins.Value)
 
             'Break after minutes
-            .AutoBreak.AfterMins = CInt(Me.nudBreakAfterMins.Value)
+            .AutoBreak.AfterMins = CInt(Me.nudBreakLonger.Value)
 
             .WriteConfig(Me.OrgName)
 
@@ -143,7 +143,7 @@ Partial Public Class frmLorvoNoConfig
                 ' unchecked shows every row.
                 row.Visible = Not chkShowMissingCompanyIDS.Checked
 
-                If row(GridMappings_colDomeCompanyID) = "" Then
+                If row(BridaToClasses.SiteDTNames.CompanyId) = "" Then
                     If chkShowMissingCompanyIDS.Checked Then
                         row.Visible = True
                     End If

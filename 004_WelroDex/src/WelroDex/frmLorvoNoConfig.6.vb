@@ -20,7 +20,7 @@ Partial Public Class frmLorvoNoConfig
 
         ' Only visible rows take part. Both lists are built before the optional clear.
         Dim BridaToStaff As List(Of Row) = GridRowHelper.CollectVisibleRows(grdBridaToStaff.Rows, grdBridaToStaff.Rows.Fixed, True, True)
-        Dim SilkStaff As List(Of Row) = GridRowHelper.CollectVisibleRows(grdSilkStaff.Rows, grdSilkStaff.Rows.Fixed, True, True)
+        Dim SilkStaff As List(Of Row) = GridRowHelper.CollectVisibleRows(grdSSStaff.Rows, grdSSStaff.Rows.Fixed, True, True)
 
         ' Answering No keeps existing links, and only unlinked rows are filled.
         If MessageBoxCompat.ShowMessage(Me, CStr(GetResourceString(665406)), MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
@@ -29,7 +29,7 @@ Partial Public Class frmLorvoNoConfig
 
         ' Drawing is suspended during the bulk edits and turned back on after the passes.
         grdBridaToStaff.Redraw = False
-        grdSilkStaff.Redraw = False
+        grdSSStaff.Redraw = False
 
         Dim StaffUtils As New Utils()
 
@@ -219,9 +219,9 @@ Partial Public Class frmLorvoNoConfig
         Next
 
         grdBridaToStaff.TopRow = 1
-        grdSilkStaff.TopRow = 1
+        grdSSStaff.TopRow = 1
         grdBridaToStaff.Redraw = True
-        grdSilkStaff.Redraw = True
+        grdSSStaff.Redraw = True
 
         ApplyStaffGridFiltering()
 

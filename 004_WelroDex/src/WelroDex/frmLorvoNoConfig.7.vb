@@ -25,7 +25,7 @@ Partial Public Class frmLorvoNoConfig
         Dim SSStaffRows As List(Of Row) = GridRowHelper.CollectVisibleRows(grdSSStaff.Rows, grdSSStaff.Rows.Fixed, True, True)
 
         If MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(665406), MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
-            btnClearMatches_Click(Nothing, Nothing)
+            ClearAllMatches(Nothing, Nothing)
         End If
 
         ' Redraw is off during the bulk cell edits and is turned back on at the end.

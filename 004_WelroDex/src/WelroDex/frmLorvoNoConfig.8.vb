@@ -21,7 +21,7 @@ Partial Public Class frmLorvoNoConfig
         ' Without clearing, rows that already hold an operator id keep their link and are skipped
         ' below.
         If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Clear the existing staff matches first?", MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
-            ClearMatches_Click(Nothing, Nothing)
+            ClearAllMatches(Nothing, Nothing)
         End If
 
         ' Redraw stays off during the bulk cell writes and is restored once all passes have

@@ -1016,7 +1016,7 @@ Partial Class frmLorvoNoConfig
         '
         Me.TitleBar.BackColor = System.Drawing.Color.White
         Me.TitleBar.ButtonHoverBackground = System.Drawing.Color.FromArgb(63, 63, 65)
-        Me.TitleBar.ControlBoxImageColour = System.Drawing.Color.DarkGray
+        Me.TitleBar.ControlBoxImageColor = System.Drawing.Color.DarkGray
         Me.TitleBar.Dock = System.Windows.Forms.DockStyle.Top
         Me.TitleBar.HighlightColor = System.Drawing.Color.DarkGray
         Me.TitleBar.HighlightOnClick = True

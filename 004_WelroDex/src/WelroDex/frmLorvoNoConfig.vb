@@ -20,6 +20,11 @@ Namespace WelroDex
         Friend WithEvents nudBreakMins As WelroDex.NewNumericUpDown
         Friend WithEvents NewLabel8 As WelroDex.NewLabel
         Friend WithEvents btnClearLinks As WelroDex.NewButton
+        ' This layout holds the shift handling and break settings on the credentials tab and has no
+        ' site choice tab, so these pages stand on no tab control and removing them changes nothing.
+        Friend WithEvents tpShiftHandling As New System.Windows.Forms.TabPage
+        Friend WithEvents tpBreaks As New System.Windows.Forms.TabPage
+        Friend WithEvents tpSiteChoice As New System.Windows.Forms.TabPage
 
         ''' <summary>
         ''' mSilkConfig and SScodeMap are Public, so code outside the form can read and replace them

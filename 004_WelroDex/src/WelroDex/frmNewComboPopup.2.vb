@@ -8,6 +8,12 @@ Partial Public Class frmNewComboPopup
 #Region " Start "
     Public WithEvents mParentCombo As WelroDex.NewCombo
 
+    ''' <summary>The drop-down list of ParentCombo.</summary>
+    Public Sub New(ByVal ParentCombo As WelroDex.NewCombo)
+        InitializeComponent()
+        mParentCombo = ParentCombo
+    End Sub
+
     Public Sub PositionMe()
         Dim loc As Point
         Dim oScreen As Rectangle

@@ -280,5 +280,29 @@ Partial Public Class frmNewLookBulkImport_API
     Friend Shared Sub SetTitleBarTitleVisible(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, NewTitleBar).TitleVisible = value
     End Sub
+
+    Friend Shared Sub SetRosterViewEnabled(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, ClientControls.ButtonListPanel).SetAllowWrap(value)
+    End Sub
+
+    Friend Shared Sub SetRosterViewIndex(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SetGapSize(value)
+    End Sub
+
+    Friend Shared Sub SetRosterViewCount(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SetButtonWidthValue(value)
+    End Sub
+
+    Friend Shared Sub SetRosterViewTitle(ByVal target As Object, ByVal value As String)
+        DirectCast(target, ClientControls.ButtonListPanel).SetSearchText(value)
+    End Sub
+
+    Friend Shared Sub SetRosterViewScale(ByVal target As Object, ByVal value As Single)
+        DirectCast(target, ClientControls.ButtonListPanel).SetFontSize(value)
+    End Sub
+
+    Friend Shared Sub SetRosterViewOffset(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SetButtonWidth(value)
+    End Sub
 End Class
 End Namespace

@@ -215,13 +215,13 @@ Partial Public Class frmNewLookClockListForRoster
             If iFitCount <= nlv.Items.Count Then
                 lItems = CollectListItems(nlv)
                 nlv.Items.Clear()
-                RestoreListviewByListOfTuples(nlv, lItems)
+                AddStaffToVisibleLists(nlv, lItems)
             End If
         ElseIf nlv.Columns.Count = 2 Then
             If iFitCount > nlv.Items.Count Then
                 listOfTuples = CollectListItems(nlv)
                 nlv.Items.Clear()
-                RestoreListviewByListOfTuples(nlv, listOfTuples)
+                AddStaffToVisibleLists(nlv, listOfTuples)
             End If
         End If
 

@@ -91,5 +91,25 @@ Partial Public Class frmNewLookClockListForRoster
     Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
         Return Global.WelroDex._comodMain.UseRebrandDarkMode()
     End Function
+
+    Friend Shared Function IsDepartmentRestricted(ByVal access As Object) As Boolean
+        Return DirectCast(access, clAccess).RestrictDepartments
+    End Function
+
+    Friend Shared Function MeasureTextWidth(ByVal utils As Object, ByVal parent As Object, ByVal text As Object) As Size
+        Return DirectCast(utils, Utils).Textwidth(DirectCast(parent, Control), CStr(text))
+    End Function
+
+    Friend Shared Sub NewListViewGroupSort(ByVal names As Object)
+        DirectCast(names, List(Of String)).Sort()
+    End Sub
+
+    Friend Shared Sub NewComboBoxItemToggleQuick(ByVal target As Object, ByVal text As Object, ByVal isChecked As Boolean)
+        DirectCast(target, NewCombo).AddItem(CStr(text), isChecked)
+    End Sub
+
+    Friend Shared Sub SaveFormLocationOptions(ByVal form As Object)
+        Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
+    End Sub
 End Class
 End Namespace

@@ -87,5 +87,17 @@ Partial Public Class frmNewLookEmailSend
     Friend Shared Function GetMainGrid2(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookEmailSend).grdMain
     End Function
+
+    Friend Shared Function CanAccessAllDepartments(ByVal access As Object) As Boolean
+        Return DirectCast(access, clAccess).AllDepartmentsAccessible()
+    End Function
+
+    Friend Shared Function GetWarningColor() As Color
+        Return Color.Yellow
+    End Function
+
+    Friend Shared Function IsRosterRepublishOptional(ByVal siteCode As Object) As Boolean
+        Return modRosterPublishing.RosterRepublishOptional(CStr(siteCode))
+    End Function
 End Class
 End Namespace

@@ -50,5 +50,9 @@ Partial Public Class frmNewLookImportAccruals
             MyBase.Dispose(disposing)
         End Try
     End Sub
+
+    Friend Shared Sub AddDataColumn(ByVal columns As Object, ByVal name As Object)
+        DirectCast(columns, DataColumnCollection).Add(CStr(name))
+    End Sub
 End Class
 End Namespace

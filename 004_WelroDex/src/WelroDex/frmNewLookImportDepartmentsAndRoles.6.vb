@@ -348,5 +348,57 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
     Friend Shared Function GetPayrollPassword(ByVal settings As Object) As Object
         Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).Password
     End Function
+
+    Friend Shared Sub AddAllowance(ByVal allowances As Object, ByVal name As String, ByVal doesNotFlowToEndOfDay As Boolean, ByVal jobCode As String, ByVal parallelJobCode As String, ByVal gpsX As String, ByVal gpsY As String, ByVal inactive As Boolean)
+        DirectCast(allowances, clSiteSettings.clAllowances).Add(name, doesNotFlowToEndOfDay, jobCode, parallelJobCode, gpsX, gpsY, inactive)
+    End Sub
+
+    Friend Shared Sub AddDepartment(ByVal departments As Object, ByVal name As String, ByVal myobJob As String, ByVal parallelMyobJob As String, ByVal ratio As Integer)
+        DirectCast(departments, clGarviDexSettings.clDepartments).Add(name, myobJob, parallelMyobJob, ratio)
+    End Sub
+
+    Friend Shared Sub ClearRowAddInfo(ByVal rows As Object)
+        DirectCast(rows, uctGrid.rowAddInfo).Clear()
+    End Sub
+
+    Friend Shared Function FindAllowanceIndexByJob(ByVal allowances As Object, ByVal job As String) As Integer
+        Return DirectCast(allowances, clSiteSettings.clAllowances).IndexOfJob(job)
+    End Function
+
+    Friend Shared Function FindAllowanceIndexByParallelJob(ByVal allowances As Object, ByVal job As String) As Integer
+        Return DirectCast(allowances, clSiteSettings.clAllowances).IndexOfParallelJob(job)
+    End Function
+
+    Friend Shared Function FindDepartmentIndexByMyobJob(ByVal departments As Object, ByVal job As String) As Integer
+        Return DirectCast(departments, clGarviDexSettings.clDepartments).IndexOfMYOBJob(job)
+    End Function
+
+    Friend Shared Function FindDepartmentIndexByParallelMyobJob(ByVal departments As Object, ByVal job As String) As Integer
+        Return DirectCast(departments, clGarviDexSettings.clDepartments).IndexOfParallelMYOBJob(job)
+    End Function
+
+    Friend Shared Function GetMyobEmailForPayroll(ByVal settings As Object) As Object
+        Return _comodMain.GetMyMYOBEmailForPayrollSystem(DirectCast(settings, clGlobalSettings.MyobSettings))
+    End Function
+
+    Friend Shared Function GetMyobPasswordForPayroll(ByVal settings As Object) As Object
+        Return _comodMain.GetMyMYOBPasswordForPayrollSystem(DirectCast(settings, clGlobalSettings.MyobSettings))
+    End Function
+
+    Friend Shared Function GetUserIdForPayroll(ByVal settings As Object) As Object
+        Return _comodMain.GetUserIdForPayrollSystem(DirectCast(settings, clGlobalSettings.MyobSettings))
+    End Function
+
+    Friend Shared Function GetTitleBar(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportDepartmentsAndRoles).NewTitleBar1
+    End Function
+
+    Friend Shared Function IsInDesignMode(ByVal target As Object) As Boolean
+        Return ColorImaging.UiHelpers.IsRunningInDesigner(DirectCast(target, System.ComponentModel.IComponent))
+    End Function
+
+    Friend Shared Sub SyncMyobSettings(ByVal companyFile As String, ByVal settings As Object)
+        ReckonApiBridge.LoadPayrollCredentials(companyFile, DirectCast(settings, clGlobalSettings.MyobSettings))
+    End Sub
 End Class
 End Namespace

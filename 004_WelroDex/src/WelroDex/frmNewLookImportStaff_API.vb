@@ -484,5 +484,69 @@ Partial Class frmNewLookImportStaff_API
     Friend Shared Function GetBlueColor2() As Color
         Return Color.Blue
     End Function
+
+    Friend Shared Function GetPanel110(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportStaff_API).Panel1
+    End Function
+
+    Friend Shared Function GetCommaDelimitationRdo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportStaff_API).rdoCommaDelimitation
+    End Function
+
+    Friend Shared Function GetSpaceDelimitationRdo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportStaff_API).rdoSpaceDelimitation
+    End Function
+
+    Friend Shared Function GetOtherDelimitationRdo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportStaff_API).rdoOtherDelimitation
+    End Function
+
+    Friend Shared Function GetPayrollCodeRdo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportStaff_API).rdoPayrollCode
+    End Function
+
+    Friend Shared Function GetPayrollCodeUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookImportStaff_API).nlnudPayrollCodeMappings
+    End Function
+
+    Friend Shared Sub SetSemicolonRadio(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookImportStaff_API).nlraSemi = DirectCast(value, NewRadioButton)
+    End Sub
+
+    Friend Shared Sub SetPayrollCodeDelimitationRadio(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookImportStaff_API).rdoPayrollCode = DirectCast(value, RadioButton)
+    End Sub
+
+    Friend Shared Function GetGridForeColor() As Color
+        Return Color.Black
+    End Function
+
+    Friend Shared Sub SetGridAllowRowDrag2(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid).usrAllowRowDrag = value
+    End Sub
+
+    Friend Shared Sub SetGridColWidthIsPercentage(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid).usrColWidthIsPercentage = value
+    End Sub
+
+    Friend Shared Sub SetGridIncludeCommas2(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid).usrIncludeCommasInNumericValues = value
+    End Sub
+
+    Friend Shared Sub SetPawsValueOne(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SetGapSize(value)
+    End Sub
+
+    Friend Shared Sub SetPawsValueTwo(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SetButtonWidthValue(value)
+    End Sub
+
+    Friend Shared Sub SetPawsText(ByVal target As Object, ByVal value As String)
+        DirectCast(target, ClientControls.ButtonListPanel).SetSearchText(value)
+    End Sub
+
+    Friend Shared Sub SetPawsSelectedIndex(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex = value
+    End Sub
 End Class
 End Namespace

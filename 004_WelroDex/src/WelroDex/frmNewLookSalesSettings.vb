@@ -45,5 +45,9 @@ Partial Public Class frmNewLookSalesSettings
     Friend Shared Function LookupByCode(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
+
+    Friend Shared Sub ApplyControlStyle(ByVal form As Object)
+        Helpers2.SkinModule.SkinFormAndFitScreen(DirectCast(form, Form), False)
+    End Sub
 End Class
 End Namespace

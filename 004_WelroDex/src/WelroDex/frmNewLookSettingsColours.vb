@@ -314,5 +314,15 @@ Public Class frmNewLookSettingsColours
 
     End Sub
 
+
+    ''' <summary>
+    ''' The position of the overtime area's own colour in TempColours, or -1 when it has none.
+    ''' </summary>
+    Private Function FindForName(ByVal areaName As String) As Integer
+        For i As Integer = 0 To TempColours.Count - 1
+            If TempColours(i).OTCol = areaName Then Return i
+        Next
+        Return -1
+    End Function
 End Class
 End Namespace

@@ -40,5 +40,21 @@ Partial Public Class frmNewLookSettingsDepartments_API
     Friend Shared Sub CloseForm4(ByVal form As Object)
         Global.Availability.Dialogs.AvailabilityForm.CloseForm(form)
     End Sub
+
+    Friend Shared Sub AutoSizeListColumns(ByVal list As Object)
+        DirectCast(list, NewListView).AutoSizeCols()
+    End Sub
+
+    Friend Shared Function ConvertToParallelSettings(ByVal settings As Object) As Object
+        Return ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(DirectCast(settings, clGlobalSettings))
+    End Function
+
+    Friend Shared Sub RaiseFormShown(ByVal form As Object)
+        DirectCast(form, frmNewLookSettingsDepartments_API).ReloadDepartmentRows(form, EventArgs.Empty)
+    End Sub
+
+    Friend Shared Sub SendSiteSettingsToPortal(ByVal siteCode As Object, ByVal settings As Object)
+        modSportal.SendSiteSettings(CStr(siteCode), DirectCast(settings, clSiteSettings))
+    End Sub
 End Class
 End Namespace

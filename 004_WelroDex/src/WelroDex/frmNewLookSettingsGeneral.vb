@@ -126,5 +126,21 @@ Partial Public Class frmNewLookSettingsGeneral
     Friend Shared Function ResolveFromIndex(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
+
+    Friend Shared Function IsValidEmail(ByVal email As Object, ByVal blankIsValid As Boolean) As Boolean
+        Return Utils.ValidEmail(CStr(email), blankIsValid)
+    End Function
+
+    Friend Shared Function LoggedInAsSystemEngineer() As Boolean
+        Return _comodFiles.Access.LoggedInAsSystemEngineer()
+    End Function
+
+    Friend Shared Function Run_SportalSql(ByVal sql As Object) As DataTable
+        Return modSportal.Get_SportalTable(CStr(sql))
+    End Function
+
+    Friend Shared Function YNBool(ByVal value As Boolean) As String
+        Return modSportal_SharedClasses.BoolToYN(value)
+    End Function
 End Class
 End Namespace

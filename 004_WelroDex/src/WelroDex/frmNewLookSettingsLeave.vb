@@ -39,5 +39,9 @@ Partial Public Class frmNewLookSettingsLeave
     Friend WithEvents ncmbPayGroup As NewCombo
     Friend WithEvents nckHideUnhideNtBookable As NewCheckBox
     Friend WithEvents nchkHideLeaveReqIfbooked As NewCheckBox
+
+    Friend Shared Function GetMainSplitContainer(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsLeave).nssMain
+    End Function
 End Class
 End Namespace

@@ -1537,6 +1537,70 @@ Namespace WelroDex
         Friend Shared Function IsLoggedInAsSystemEngineer(ByVal access As Object) As Boolean
             Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
         End Function
+
+    Friend Shared Function GetStoreCredentialsCheck3(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).StoreCredentialsGloballyCheckBox
+    End Function
+
+    Friend Shared Sub SetStoreCredentialsCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookSettingsPayrollConnection).StoreCredentialsGloballyCheckBox = DirectCast(value, CheckBox)
+    End Sub
+
+    Friend Shared Function GetMyobEmailText(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobEmailTextBox
+    End Function
+
+    Friend Shared Sub SetMyobEmailText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookSettingsPayrollConnection).MyobEmailTextBox = DirectCast(value, TextBox)
+    End Sub
+
+    Friend Shared Function GetMyobPasswordText(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobPasswordTextBox
+    End Function
+
+    Friend Shared Sub SetMyobPasswordText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookSettingsPayrollConnection).MyobPasswordTextBox = DirectCast(value, TextBox)
+    End Sub
+
+    Friend Shared Function GetUserIdText(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).UserIdTextBox
+    End Function
+
+    Friend Shared Sub SetMyobIpGroupCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookSettingsPayrollConnection).MyobIpCheck = DirectCast(value, uctGroupCheck)
+    End Sub
+
+    Friend Shared Function GetMyobIpText(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobIpTextBox
+    End Function
+
+    Friend Shared Sub SetMyobIpText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookSettingsPayrollConnection).MyobIpTextBox = DirectCast(value, TextBox)
+    End Sub
+
+    Friend Shared Sub SetDefaultTrackText(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookSettingsPayrollConnection).ntbDefaultTrack = DirectCast(value, NewTextBox)
+    End Sub
+
+    Friend Shared Function GetHourlyOnlyRadio(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).OnlyCheckHourlyOption
+    End Function
+
+    Friend Shared Function GetUpdateSplitTimesheetBatches(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).SplitTimesheetBatchesUpDown
+    End Function
+
+    Friend Shared Function GetDepartmentCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).ByDepartmentCheckBox
+    End Function
+
+    Friend Shared Sub SetFormCancelButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookSettingsPayrollConnection).CancelButton = DirectCast(value, Button)
+    End Sub
+
+    Friend Shared Function GetMainSection(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsPayrollConnection).nssMain
+    End Function
     End Class
 
 End Namespace

@@ -742,5 +742,45 @@ Partial Class frmNewLookSettingsRoster
     Friend Shared Function IsSystemEngineerAccess(ByVal access As Object) As Boolean
         Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
+
+    Friend Shared Function GetBudgetingList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nlpBudgeting
+    End Function
+
+    Friend Shared Function GetShiftchangeConfirmationList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nlpShiftchangeConfirmation
+    End Function
+
+    Friend Shared Function GetCompactColoursCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ncoCompactColours
+    End Function
+
+    Friend Shared Function GetLoadingPercentBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nudPcntLoading
+    End Function
+
+    Friend Shared Function GetSpreadAmountBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).nudSpreadAmount
+    End Function
+
+    Friend Shared Function GetPickerRotations(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ndtRotations
+    End Function
+
+    Friend Shared Function GetPickerLeaveBegin(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookSettingsRoster).ndtLeaveBegin
+    End Function
+
+    Friend Shared Function GetCustomerSitesList(ByVal siteCode As Object) As Object
+        Return modSportal.GetSportalSiteRec(CStr(siteCode))
+    End Function
+
+    Friend Shared Function GetSportalTable(ByVal sql As Object) As Object
+        Return modSportal.Get_SportalTable(CStr(sql))
+    End Function
+
+    Friend Shared Function RunSportalSqlCommand(ByVal sql As Object) As Object
+        Return modSportal.Run_SportalSqlCmd(CStr(sql))
+    End Function
 End Class
 End Namespace

@@ -85,5 +85,13 @@ Partial Public Class frmNewLookSettingsTimesheets
     Friend Shared Sub SaveLocalOptions(ByVal form As Object)
         Global.WelroDex.frmNewLookMain.SaveLocalOptions(form)
     End Sub
+
+    Friend Shared Function GetFormBackColour() As Color
+        Return Color.White
+    End Function
+
+    Friend Shared Function GetHighlightColour() As Color
+        Return Color.DarkGray
+    End Function
 End Class
 End Namespace

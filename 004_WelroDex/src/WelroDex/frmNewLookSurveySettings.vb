@@ -23,5 +23,13 @@ Partial Public Class frmNewLookSurveySettings
         AutofitGrid(grdQuestions)
     End Sub
 
+
+    Friend Shared Sub InitializeColumLayout(ByVal grid As Object)
+        DirectCast(grid, C1FlexGrid).AutoSizeCols()
+    End Sub
+
+    Friend Shared Sub AutofitGrid(ByVal grid As Object)
+        DirectCast(grid, C1FlexGrid).AutoSizeRows()
+    End Sub
 End Class
 End Namespace

@@ -22,10 +22,10 @@ Namespace WelroDex
                 LegacyBottomPanel.Visible = True
                 AppSettings.ControlHelpers.ReplaceControl(btnCancel, nbtCancel)
                 AppSettings.ControlHelpers.ReplaceControl(btnDone, nbtSave)
-                AppSettings.ControlHelpers.ReplaceControl(btnNewGroup, nbtNewGroup)
+                AppSettings.ControlHelpers.ReplaceControl(btnNewGroup, nbtnNewGroup)
                 AppSettings.ControlHelpers.ReplaceControl(btnPreview, nbtnPreview)
                 AppSettings.ControlHelpers.ReplaceControl(chkShowDisabled, nchkShowDisabled)
-                AppSettings.ControlHelpers.ReplaceGrid(grdOA)
+                AppSettings.ControlHelpers.ApplyRebrandFlexGridStyle(grdAllowAvail)
             Else
                 pnlbottom.Visible = True
                 TopButtonPanel2.Visible = True
@@ -33,7 +33,7 @@ Namespace WelroDex
                 LegacyBottomPanel.Visible = False
             End If
             LoadInfo()
-            ControlHelpers.ControlHelper.ApplyLayout(Me, False)
+            ControlTools.ControlLayout.Apply(Me)
         End Sub
 
         Public Sub InitialiseAvailGrid()
@@ -138,7 +138,7 @@ Namespace WelroDex
                     dr("Name") = ""
 
                     If AllowanceDef IsNot Nothing Then
-                        dr("fGrp") = AllowanceDef.ID
+                        dr("fGrp") = AllowanceDef.API_ID
                         dr("Active") = AllowanceDef.Enabled
                         dr("Agency") = AllowanceDef.UserTxt
                         dr("Type") = GetPromptTypeDescription(AllowanceDef.Ptype)
@@ -171,7 +171,7 @@ Namespace WelroDex
                 End If
             Next
 
-            With grdOA
+            With grdAllowAvail
                 ' Drawing stays off until all column settings are done.
                 .Redraw = False
                 .DataSource = mydt

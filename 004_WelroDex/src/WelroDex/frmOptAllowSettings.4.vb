@@ -149,7 +149,7 @@ Partial Public Class frmOptAllowSettings
         If fromroleScreen Then
             retOptAllowances = NewOptAllow
 
-            RaiseEvent NeedsSaving(Me)
+            RaiseEvent NeedsSaving()
 
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()

@@ -16,7 +16,7 @@ Partial Public Class frmOptAllowSettings
         Dim sKey As String = ""
         ' sKey from this read is passed back to WriteBlob below, so the same user blob is
         ' overwritten.
-        SportalRestAPI.restAPIBlob.ReadBlob(Cloud.Session.modSession.Username, SportalRestAPI.restAPIBlob.cBlobStore.eBlobKeyType.User, StringResources2.StringTable.GetMessageText(704580), sJSON, sKey)
+        SportalRestAPI.restAPIBlob.ReadBlob(Cloud.Session.modSession.Username, SportalRestAPI.restAPIBlob.cBlobStore.eBlobKeyType.By_UserRef, StringResources2.StringTable.GetMessageText(704580), sJSON, sKey)
 
         Dim allowances As List(Of ObsaTo.Core.OptAllowance) = AllowanceHelpers.AllowanceUtils.CloneAllAllowances(tallowances)
 
@@ -37,7 +37,7 @@ Partial Public Class frmOptAllowSettings
 
         Dim sBlob As String = ObsaTo.Core.JSONSerialise(allowanceInputs, New String() {})
 
-        SportalRestAPI.restAPIBlob.WriteBlob(Cloud.Session.modSession.Username, SportalRestAPI.restAPIBlob.cBlobStore.eBlobKeyType.User, StringResources2.StringTable.GetMessageText(704580), sBlob, True, 0, sKey)
+        SportalRestAPI.restAPIBlob.WriteBlob(Cloud.Session.modSession.Username, SportalRestAPI.restAPIBlob.cBlobStore.eBlobKeyType.By_UserRef, StringResources2.StringTable.GetMessageText(704580), sBlob, True, 0, sKey)
 
     End Sub
 

@@ -44,6 +44,27 @@ Partial Public Class frmOptAllowSettings
         End Property
     End Class
 
+    ''' <summary>
+    ''' Columns of the allowance grid, named as InitialiseAvailGrid builds its table: the role,
+    ''' its display text (Agency), prompt type, group (Name), the three clocking choices (Def = not
+    ''' shown, Web = on clock-in, CO = on clock-out), default value and limits, and the end date.
+    ''' </summary>
+    Private NotInheritable Class ColNames
+        Public Const RoleName As String = "Role"
+        Public Const UserTxt As String = "Agency"
+        Public Const TypeName As String = "Type"
+        Public Const GroupName As String = "Name"
+        Public Const Show As String = "Def"
+        Public Const Enabled As String = "Web"
+        Public Const Setascurrent As String = "CO"
+        Public Const DefaultValue As String = "DefVal"
+        Public Const ValMin As String = "MinV"
+        Public Const ValMax As String = "MaxV"
+        Public Const EffTo As String = "EffTo"
+        ''' <summary>Group offered when no grouping names exist yet.</summary>
+        Public Const Ungrouped_Secured As String = ""
+    End Class
+
 #End Region
 
     ''' <summary>

@@ -423,7 +423,7 @@ Public Class frmOptAllowancePopup
         Dim lastctl As Control
 
         ' Rebuilt on every filter change, so it starts from an empty panel.
-        ControlHelpers.ControlHelper.ApplyVisualStyle(pnlprompts)
+        ControlTools.ControlLayout.Apply(pnlprompts)
 
         pnlprompts.Controls.Clear()
 
@@ -567,7 +567,7 @@ Public Class frmOptAllowancePopup
 
         End With
 
-        ControlHelpers.ControlHelper.ResumeAllLayout(pnlprompts)
+        ControlTools.ControlLayout.ResumeDrawing(pnlprompts)
 
     End Sub
 

@@ -136,7 +136,7 @@ Partial Public Class frmQualification_API
 
         ' The compact-view form is assigned to a frmQualificationCreate variable, so it must
         ' derive from that class.
-        If AppSettings.ControlHelpers.IsCompactView Then
+        If AppSettings.ControlHelpers.CaptureInProgress Then
             fUpdate = New frmNewLookQualificationCreate(sQualCode, sQualification, bRequireRenewal, bShowNotification, iNotificationMonths, shadeColor, foreColor)
         Else
             fUpdate = New frmQualificationCreate(sQualCode, sQualification, bRequireRenewal, bShowNotification, iNotificationMonths, shadeColor, foreColor)

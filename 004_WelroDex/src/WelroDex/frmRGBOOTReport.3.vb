@@ -1,6 +1,6 @@
 Imports System.IO
 
-Imports c1 = C1.Win.C1FlexGrid
+Imports fg = C1.Win.C1FlexGrid
 
 Imports CompilerShims
 Imports WelroDex.Cloud.Session
@@ -15,7 +15,7 @@ Partial Public Class frmRGBOOTReport
 
     ' Repeats grdStaff of frmRGBOOTReport.vb (line 11) and SiteList of frmRGBOOTReport.2.vb (line 52), the copies that are built.
 #If False Then
-    Private Property grdStaff As c1.C1FlexGrid
+    Private Property grdStaff As fg.C1FlexGrid
 
     Public Property SiteList As SortedList(Of String, clGarviDexSettings)
 #End If
@@ -43,7 +43,7 @@ Partial Public Class frmRGBOOTReport
         UpdateNeeded = False
         grdStaff.Enabled = False
 
-        Dim grd As c1.C1FlexGrid = grdStaff
+        Dim grd As fg.C1FlexGrid = grdStaff
         grd.DataSource = Nothing
         grd.BeginUpdate()
 
@@ -84,7 +84,7 @@ Partial Public Class frmRGBOOTReport
                     ' Active staff are always listed. Terminated staff are listed only while
                     ' chkTermed is checked.
                     If EEStaff.TerminationDate.Set = False Or _
-                      (EEStaff.TerminationDate.Set = True AndAlso chkTermed.Checked = True) Then
+                      (EEStaff.TerminationDate.Set = True AndAlso chkShowTerminated.Checked = True) Then
 
                         Dim ROW As DataRow = DT.NewRow
 
@@ -153,7 +153,7 @@ Partial Public Class frmRGBOOTReport
         '//=================================================================================================================
         '//Business Purpose: Code to check or uncheck all visible check marks in column 0 of the grid (in response to the Select State)
         '//=================================================================================================================
-        Dim grd As c1.C1FlexGrid = grdStaff
+        Dim grd As fg.C1FlexGrid = grdStaff
         Dim maxRow = grd.Rows.Count - 1 : Dim currRow As Integer
 
         ' This starts at row 1, so only one fixed row is assumed. Group rows and hidden rows are
@@ -177,8 +177,8 @@ Partial Public Class frmRGBOOTReport
 
     Public Sub ApplyFilter()
 
-        Dim val1 As String = txtStaffName.Text.ToLower
-        Dim val2 As String = comAreas.Text.ToLower
+        Dim val1 As String = txtfilter.Text.ToLower
+        Dim val2 As String = txtPayGroupFilter.Text.ToLower
         Dim staffName As String
         Dim group As String
         Dim ShowRow As Boolean
@@ -218,7 +218,7 @@ Partial Public Class frmRGBOOTReport
 
         Next
 
-        Dim GridRowsToShow As New List(Of c1.Row)
+        Dim GridRowsToShow As New List(Of fg.Row)
 
         ' A group row stays visible only if a data row after it, up to the next group row, is
         ' visible.
@@ -260,7 +260,7 @@ Partial Public Class frmRGBOOTReport
 
         ' Rows hidden by the name and pay-group filter are hidden again after any column filters
         ' run.
-        For Each HiddenRow As c1.Row In GridRowsToShow
+        For Each HiddenRow As fg.Row In GridRowsToShow
             HiddenRow.Visible = False
         Next
 

@@ -48,7 +48,7 @@ Partial Public Class frmRGBOOTReport
 
         AddHandler Me.ReportReady, AddressOf Me.FixHeadings
 
-        AddHandler Me.FlexGroupControl1.GroupsChanged, AddressOf GroupsChanged
+        AddHandler Me.ReportGroup.GroupsChanged, AddressOf GroupsChanged
 
     End Sub
 
@@ -73,7 +73,7 @@ Partial Public Class frmRGBOOTReport
         ' The first columns, one per group name in the CSV, are skipped as group columns. For
         ' example, "Dept,Site" gives 2, so scanning starts at column 2. An empty CSV still splits
         ' to one item, so column 0 is skipped then too.
-        ag = Me.FlexGroupControl1.GroupsAsCSV.Split(","c).ToList().Count
+        ag = Me.ReportGroup.GroupsAsCSV.Split(","c).ToList().Count
 
         For ai As Integer = ag To Me.ReportGrid.Cols.Count - 1
             c = True

@@ -57,7 +57,7 @@ Partial Public Class frmRGBOOTReport
                 ' With no timesheets in the period, the labels come only from the pay group in
                 ' effect now.
                 If TimeSheets.Count = 0 Then
-                    Dim PayGroupInfo As Core.PayGroup = SiteFiles.Site_PayGroups(Me)(Now)
+                    Dim PayGroupInfo As Core.PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(SiteFiles.Site_PayGroups(Me), Now)
 
                     For Col_ix As Integer = 0 To PayGroupInfo.Columns.Count - 1
                         Dim ColName As String = PayGroupInfo.Columns(Col_ix).Name
@@ -73,7 +73,7 @@ Partial Public Class frmRGBOOTReport
                         ' A timesheet saved without pay-group columns is given the current pay
                         ' group, which changes the object returned by the site.
                         If st_TS_Site.PayGroups.Columns.Count = 0 Then
-                            st_TS_Site.PayGroups = SiteFiles.Site_PayGroups(Me)(Now)
+                            st_TS_Site.PayGroups = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(SiteFiles.Site_PayGroups(Me), Now)
                         End If
 
                         For Col_ix As Integer = 0 To st_TS_Site.PayGroups.Columns.Count - 1
@@ -87,7 +87,7 @@ Partial Public Class frmRGBOOTReport
                         ' The current pay group's columns are added as well, so the labels cover
                         ' both past and current columns. For each column name the first title seen
                         ' wins.
-                        Dim PayGroupInfo As Core.PayGroup = SiteFiles.Site_PayGroups(Me)(Now)
+                        Dim PayGroupInfo As Core.PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(SiteFiles.Site_PayGroups(Me), Now)
 
                         For Col_ix As Integer = 0 To PayGroupInfo.Columns.Count - 1
                             Dim ColName As String = PayGroupInfo.Columns(Col_ix).Name
@@ -101,7 +101,7 @@ Partial Public Class frmRGBOOTReport
             End If
         Next
 
-        BuildDataTable()
+        MakeDataTable()
 
         Dim LastSiteYN As New List(Of String)
 

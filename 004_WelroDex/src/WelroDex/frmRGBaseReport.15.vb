@@ -37,7 +37,7 @@ Partial Public Class frmRGBaseReport
         Dim ThisIndex As Integer
         Dim oReport As clCustomReportsList.clCustomReport
         If CustomReports.Count <> 0 Then
-            ThisIndex = CustomReports.IndexOf(CStr(cmbCustomReports.SelectedValue))
+            ThisIndex = CustomReports.indexofCustomId(CStr(cmbCustomReports.SelectedValue))
             If ThisIndex >= 0 Then
                 ' Cleared before the reload and reset so they do not pick up the deleted report's
                 ' id.

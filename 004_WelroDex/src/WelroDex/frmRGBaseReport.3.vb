@@ -91,10 +91,13 @@ Partial Public Class frmRGBaseReport
 #End Region
 
 #Region " Properties "
-    Public ReadOnly Property AllowCustomisation() As String
+    Public Property AllowCustomisation() As String
         Get
             Return ReportTitle2
         End Get
+        Set(ByVal value As String)
+            ReportTitle2 = value
+        End Set
     End Property
     Public Property DoNotDatabind() As Boolean
         Get

@@ -329,7 +329,7 @@ Partial Public Class frmRGBaseReport
             Qry = Qry & " AND Name = " & Utilities.Squote(LoadCustomReportID.ToUpper())
         End If
 
-        dt = Load_DataTable(Qry)
+        dt = modSportal.Get_SportalTable(Qry)
         If Not IsNothing(dt) Then
             If dt.Rows.Count > 0 Then
                 ' We only have the ability for one per user per report. 

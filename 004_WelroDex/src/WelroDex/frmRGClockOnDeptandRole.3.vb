@@ -86,7 +86,7 @@ Partial Public Class frmRGClockOnDeptandRole
     If lcrosters.Count > 0 Then
       lcSQL = lcSQL & StringTable.StringTable.GetMessageText(554430) & lcStaffListStr
     End If
-    lcDT = ReadDataTable(lcSQL)
+    lcDT = modSportal.Get_SportalTable(lcSQL)
 
     If lcDT IsNot Nothing Then
       If lcDT.Rows.Count > 0 Then

@@ -100,9 +100,9 @@ Partial Public Class frmRGClockOnDeptandRole
                                 If Not ThisSiteInfo.EmployeeInAllowedDepts(StaffRecord) Then Continue For
                             End If
                         End If
-                        WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(ThisSiteInfo.SiteCode, StaffRecord, Me.rbtnname.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
+                        WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(ThisSiteInfo.SiteCode, StaffRecord, Me.rdSurnameFirstName.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
                         WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(ThisSiteInfo.Site_Stafflist(), StaffID, True)
-                        DefaultDepartment = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.DefaultDepartment(StaffRecord, ThisSiteInfo.SiteCode, _comodFiles.GarviDex)
+                        DefaultDepartment = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(StaffRecord, ThisSiteInfo.SiteCode, _comodFiles.GarviDex)
 
                         For ClkIndex = 0 To StartTimes.Count - 1
                             ThisStartRoster = StartTimes(ClkIndex)
@@ -183,7 +183,7 @@ Partial Public Class frmRGClockOnDeptandRole
             If ThisStaffIndex >= 0 Then
                 ThisRosterStaffRecord = ThisSiteInfo.Site_Stafflist().Items(ThisStaffIndex)
             End If
-            StaffName = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(SiteCode, ThisRosterStaffRecord, Me.rbtnname.Checked, False, False, False, False, False, False, False)
+            StaffName = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(SiteCode, ThisRosterStaffRecord, Me.rdSurnameFirstName.Checked, False, False, False, False, False, False, False)
             For Each thissplit As Split In MasterRosterKeys.Values(ItemIndex)
                 Dim Total As Integer
                 Dim StartTime As String

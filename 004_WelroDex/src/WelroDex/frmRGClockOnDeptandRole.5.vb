@@ -174,7 +174,7 @@ Partial Public Class frmRGClockOnDeptandRole
             ' departments are left out.
             If ThisInfo.RestrictDepartments AndAlso Not ThisInfo.AllDepartmentsAccessible AndAlso Not ThisInfo.EmployeeInAllowedDepts(ThisStaff) Then Continue For
 
-            StaffName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(SiteCode, ThisStaff, rbSurnameFirstName.Checked, False, False, False, False, False, False, False)
+            StaffName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(SiteCode, ThisStaff, rdSurnameFirstName.Checked, False, False, False, False, False, False, False)
             SiteName = ThisInfo.SiteName
 
             TotalMinutes = StaffAndDeptAndPayGp(StaffKey)

@@ -40,6 +40,14 @@ Public Class frmRGDailyStaffNotes
     ''' staff. ValidTabInfo relies on this order, because it treats index 0 as sites and index 1 as
     ''' the period.
     ''' </summary>
+    ' The wizard positions of the report's steps, in the order ValidTabInfo expects.
+    Private Enum StepTypes
+        stp_SiteList = 0
+        stp_Date = 1
+        stp_tab = 2
+        stp_StaffList = 3
+    End Enum
+
     Public Overrides Sub LoadSteps()
         Dim thisStep As Integer = -1
 

@@ -113,7 +113,7 @@ Public Class frmRGDeptListSelection
             .Cols(2).Caption = "MYOBJob"
 
             Dim added As New List(Of String)
-            For Each site In SiteList.Keys
+            For Each site As String In SiteList.Keys
                 aSiteFiles = CompilerShims.RosterHelpers.GetSiteFiles(Me.ParentForm, site, GarviDex, newAccess)
                 If CompilerShims.RosterHelpers.TryLoadAccount(site) Then
                     ' Sites caches the first clsSiteFiles built for each site for the life of the

@@ -126,7 +126,7 @@ Partial Public Class frmRGExceptions
             Me.DateRangeOrPeriodSelection.SiteList = Me.SiteListSelection.SelectedSitesGarviDexList
         End If
 
-        DateRangeOrPeriodSelection.LoadPeriods(Me.SiteListSelection.SelectedSitesListCount = 1)
+        DateRangeOrPeriodSelection.ShowPeriodSel = (Me.SiteListSelection.SelectedSitesListCount = 1)
 
     End Sub
 

@@ -98,7 +98,7 @@ Partial Public Class frmRGExceptions
             .Columns.Add(StringTable.StringTable.GetMessageText(561946), GetType(Decimal))
             .Columns.Add(StringTable.StringTable.GetMessageText(304398))
             ' The all option adds six decimal columns here, while the other option adds two.
-            If rbAll.Checked Then
+            If rdall.Checked Then
                 .Columns.Add(StringTable.StringTable.GetMessageText(561980), GetType(Decimal))
                 .Columns.Add(StringTable.StringTable.GetMessageText(562042), GetType(Decimal))
                 .Columns.Add(StringTable.StringTable.GetMessageText(562114), GetType(Decimal))

@@ -114,7 +114,7 @@ Partial Public Class frmRGExceptions
 
             End Select
 
-            If rbAll.Checked Then
+            If rdall.Checked Then
                 dataRow(StringTable.GetMessageText(561980)) = 0
                 dataRow(StringTable.GetMessageText(562114)) = 0
                 dataRow(StringTable.GetMessageText(562260)) = 0

@@ -169,7 +169,7 @@ Partial Public Class frmRGLeaveReport
 
                         StaffListitem = StaffList.Items(staffidx)
 
-                        If CompilerShims.RosterHelpers.DepartmentFilterEnabled Then
+                        If CompilerShims.RosterHelpers.RestrictedDepartmentsUser Then
                             ' Bookings for staff outside the allowed departments are skipped only
                             ' when the filter is enabled, the site is restricted and not every
                             ' department is accessible.
@@ -182,7 +182,7 @@ Partial Public Class frmRGLeaveReport
 
                         SiteName = thissitefile.SiteName
 
-                        StaffName = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(BookingSiteId, StaffListitem, rbSurnameFirst.Checked, False, False, False, False, False, False, False)
+                        StaffName = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(BookingSiteId, StaffListitem, rdSurnameFirstName.Checked, False, False, False, False, False, False, False)
 
                         DepartmentName = ""
 

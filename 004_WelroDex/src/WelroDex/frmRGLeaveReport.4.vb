@@ -181,7 +181,7 @@ Partial Public Class frmRGLeaveReport
 
         ' No ids, for example when the site code is not numeric, means no database query.
         If ReqIds.Count > 0 Then
-            Dim dtLeave As DataTable = GetSportalTable(StringResources2.StringTable.GetMessageText(567154) & StringResources2.StringTable.GetMessageText(567232) & StringResources2.StringTable.GetMessageText(567274) & Sel)
+            Dim dtLeave As DataTable = modSportal.Get_SportalTable(StringResources2.StringTable.GetMessageText(567154) & StringResources2.StringTable.GetMessageText(567232) & StringResources2.StringTable.GetMessageText(567274) & Sel)
 
             If dtLeave IsNot Nothing Then
                 For Each Row As Object In dtLeave.Rows

@@ -46,7 +46,7 @@ Partial Public Class frmRGLeaveReport
         ' Leave roles are loaded only for rosters or paid splits. Any failure here is ignored, and
         ' the report continues without them.
         Try
-            If rdRosters.Checked Or rdPaidSplits.Checked Then
+            If rdRoster.Checked Or rdPaidSplits.Checked Then
                 LoadLeaveRolesForSites()
             End If
         Catch ex As Exception
@@ -68,7 +68,7 @@ Partial Public Class frmRGLeaveReport
                         siteFiles = CompilerShims.RosterHelpers.GetSiteFiles(Me, siteId, _comodFiles.GarviDex, _comodFiles.Access)
                         If rdBookedLeave.Checked Then
                             GetDataFromLeaveBookings(siteId, siteFiles)
-                        ElseIf rdRosters.Checked Then
+                        ElseIf rdRoster.Checked Then
                             GetDataFromRosters(siteId, siteFiles)
                         Else
                             GetDataFromTimeSheets(siteId, siteFiles)
@@ -122,10 +122,10 @@ Partial Public Class frmRGLeaveReport
                     ' This finds the open period for the same keys whose end date is the previous
                     ' row's date. Values are escaped and quoted so they can be used in the Select
                     ' expression.
-                    filter = StringTable.GetMessageText(552820) & _comodSQL.Squote(_comodSQL.EscapeSqlText(keyValue1))
-                    filter = filter & StringTable.GetMessageText(567584) & _comodSQL.Squote(_comodSQL.EscapeSqlText(keyValue2))
-                    filter = filter & StringTable.GetMessageText(567624) & _comodSQL.Squote(_comodSQL.EscapeSqlText(keyValue3))
-                    filter = filter & StringTable.GetMessageText(567668) & _comodSQL.Squote(Format(previousDate, StringTable.GetMessageText(567706)))
+                    filter = StringTable.GetMessageText(552820) & clsUtils.Squote(clsUtils.EscapeSql(keyValue1))
+                    filter = filter & StringTable.GetMessageText(567584) & clsUtils.Squote(clsUtils.EscapeSql(keyValue2))
+                    filter = filter & StringTable.GetMessageText(567624) & clsUtils.Squote(clsUtils.EscapeSql(keyValue3))
+                    filter = filter & StringTable.GetMessageText(567668) & clsUtils.Squote(Format(previousDate, StringTable.GetMessageText(567706)))
                     matchRows = workTable.Select(filter)
 
                     Dim hasGap As Boolean = False

@@ -90,12 +90,12 @@ Partial Public Class frmRGMultiSiteTimeSheet
     ''' False leaves all of them detached.
     ''' </summary>
     Public Sub EnableHandlers(ByVal HandlersOn As Boolean)
-        RemoveHandler wgMainFlexGrid.GroupsChanged, AddressOf GroupsChanged
+        RemoveHandler ReportGroup.GroupsChanged, AddressOf GroupsChanged
         RemoveHandler SiteListSelection.GridSelectionChanged, AddressOf SiteGridChanged
         RemoveHandler StaffSelection.ucchkSelStaff.CheckedChanged, AddressOf LoadStaffSel
 
         If HandlersOn Then
-            AddHandler wgMainFlexGrid.GroupsChanged, AddressOf GroupsChanged
+            AddHandler ReportGroup.GroupsChanged, AddressOf GroupsChanged
             AddHandler SiteListSelection.GridSelectionChanged, AddressOf SiteGridChanged
             AddHandler StaffSelection.ucchkSelStaff.CheckedChanged, AddressOf LoadStaffSel
         End If

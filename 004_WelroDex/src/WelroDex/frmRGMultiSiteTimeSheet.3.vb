@@ -188,7 +188,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
                     SaveTabInfo = False
                 End If
             Case 2
-                SaveTabInfo = chkPayrollStaff.Checked Or chkNonPayrollStaff.Checked
+                SaveTabInfo = chkIncludePayrollStaff.Checked Or chkNonPayrollStaff.Checked
                 If SaveTabInfo = False Then
                     Validation.Add("No Staff were selected.")
                     SaveTabInfo = False

@@ -23,7 +23,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
     ' The passed TSPeriod is replaced, so Timeperiod always has this "dd/MM/yyyy - dd/MM/yyyy"
     ' form that the filter below matches.
     TSPeriod = Format(Startdate, "dd/MM/yyyy") & " - " & Format(EndDate, "dd/MM/yyyy")
-    If Viewmode = eViewMode.perDay Then
+    If Viewmode = eViewMode.Detailed Then
       ' DataTable.Select needs dates between # signs, and the month-name form avoids mixing up day
       ' and month.
       DateFilter = DateFilter & " and Startdate=#" & Format(WorkDate, "MMM-dd-yyyy") & "#"

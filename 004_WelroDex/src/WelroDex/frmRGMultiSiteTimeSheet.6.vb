@@ -473,7 +473,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
 
                                                 If IncludeStaff Then
 
-                                                    StaffName = FullName(SiteKey, StaffListItem, RadioButton1.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
+                                                    StaffName = FullName(SiteKey, StaffListItem, rdSurnameFirstName.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
 
                                                     Department = CStr(GetDefaultDepartment(StaffListItem, SiteKey, _comodFiles.GarviDex))
                                                     ' ShowDepartments latches on at the first non-empty
@@ -717,7 +717,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
 
                                         If Not RestrictsDepartments(BaseSheet) OrElse BaseSheet.AllDepartmentsAccessible() OrElse IsEmployeeInAllowedDepts(BaseSheet, AdjustmentStaff) Then
 
-                                            StaffName = FullName(SiteKey, AdjustmentStaff, RadioButton1.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
+                                            StaffName = FullName(SiteKey, AdjustmentStaff, rdSurnameFirstName.Checked, False, _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
                                             AdjustmentPayGroup = AdjustmentStaff.PayGroup
                                             AdjustmentDepartment = CStr(GetDefaultDepartment(AdjustmentStaff, SiteKey, _comodFiles.GarviDex))
 

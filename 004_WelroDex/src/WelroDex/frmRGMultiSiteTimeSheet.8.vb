@@ -31,7 +31,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
             ' -1 means no matching pay level, so the level rate stays 0.
             If iLevel <> -1 Then
                 eRateChange = mpaylevels(iLevel).ActualRateChange
-                If eRateChange = modEnums.enmActualRateChange.IMMEDIATELY Then
+                If eRateChange = modEnums.enmActualRateChange.ACTUAL_DATE Then
                     dtAgeDate = ActualDate
                 ElseIf eRateChange = modEnums.enmActualRateChange.START_OF_NEXT_PAY_PERIOD Then
                     dtAgeDate = StartDate

@@ -677,7 +677,7 @@ Public Class frmRGPaidHours
                                     If DayDate >= FromDate And DayDate <= ToDate Then
                                         With Hours.Rows(RowIdx)
                                             If arrColumns(ColumnIdx) = StringTable.StringTable.GetMessageText(572714) Then
-                                                intMinutes = .Days(HoursIdx)(Roles)
+                                                intMinutes = .Days(HoursIdx).RosteredMinutes(Roles)
                                             ElseIf arrColumns(ColumnIdx) = StringTable.StringTable.GetMessageText(523266) Then
                                                 sngPaid = .Days(HoursIdx).TotalDayWage
                                                 If sngPaid > 0 Then
@@ -723,7 +723,7 @@ Public Class frmRGPaidHours
                                 For DayIdx = 0 To 6
                                     HoursIdx = DayIdx + WeekOffset
                                     With Hours.Rows(RowIdx)
-                                        If .Days(HoursIdx).TotalDayWage > 0 OrElse .Days(HoursIdx)(Roles) > 0 OrElse .Days(HoursIdx).PaidMinutes(Roles) > 0 Then
+                                        If .Days(HoursIdx).TotalDayWage > 0 OrElse .Days(HoursIdx).RosteredMinutes(Roles) > 0 OrElse .Days(HoursIdx).PaidMinutes(Roles) > 0 Then
                                             HasValues = True
                                             Exit For
                                         End If

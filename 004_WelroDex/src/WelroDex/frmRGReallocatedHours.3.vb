@@ -248,7 +248,7 @@ Partial Public Class frmRGReallocatedHours
                                                 ' Falls back to the raw ReallocatedFrom value when
                                                 ' no full site name is known for it.
                                                 If CompilerShims.RosterHelpers.PageIndexes.ContainsKey(lSplit.ReallocatedFrom) Then
-                                                    lReallocatedFromName = CompilerShims.RosterHelpers.PageIndexes(lSplit.ReallocatedFrom).FullSiteName
+                                                    lReallocatedFromName = CompilerShims.RosterHelpers.PageIndexes(lSplit.ReallocatedFrom).SiteName
                                                 Else
                                                     lReallocatedFromName = lSplit.ReallocatedFrom
                                                 End If

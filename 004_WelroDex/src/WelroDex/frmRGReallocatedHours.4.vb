@@ -156,7 +156,7 @@ Partial Public Class frmRGReallocatedHours
                         If Not CompilerShims.RosterHelpers.PageIndexes.ContainsKey(key) Then
                             ReallocatedFromName = key
                         Else
-                            ReallocatedFromName = CompilerShims.RosterHelpers.PageIndexes(key).FullSiteName
+                            ReallocatedFromName = CompilerShims.RosterHelpers.PageIndexes(key).SiteName
                         End If
 
                         Dim ReallocatedToName As String = ""
@@ -169,7 +169,7 @@ Partial Public Class frmRGReallocatedHours
                         If Not CompilerShims.RosterHelpers.PageIndexes.ContainsKey(SiteName) Then
                             ReallocatedToName = SiteName
                         Else
-                            ReallocatedToName = CompilerShims.RosterHelpers.PageIndexes(SiteName).FullSiteName
+                            ReallocatedToName = CompilerShims.RosterHelpers.PageIndexes(SiteName).SiteName
                         End If
 
                         For ColumnIndex As Integer = 0 To GetSubmittedColumnCount(ts.Columns) - 1

@@ -15,7 +15,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
         Dim ASCChart As C1.Win.C1Chart.C1Chart
         Dim iDivideBy As Integer
         Dim bHistory As Boolean
-        Dim slXYPointsForChartCategory As SortedList(Of String, List(Of clsC1ChartHelper.DataPoint))
+        Dim slXYPointsForChartCategory As SortedList(Of String, List(Of clsC1ChartHelper.ClXY))
         Dim WhichOneReport As eWhichReport
         Dim ix As Integer
         Dim sKey As String
@@ -26,7 +26,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
         Dim sAreaAndMajorDuty As String
         Dim dr As DataRow()
         Dim ixdr As Integer
-        Dim clXY As clsC1ChartHelper.DataPoint
+        Dim clXY As clsC1ChartHelper.ClXY
         Dim sTitle As String
 
         sFieldSuffix = ""
@@ -107,7 +107,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
         ASCChart.ChartGroups(0).ChartData.SeriesList.Clear()
         ASCChart.Legend.Visible = False
 
-        slXYPointsForChartCategory = New SortedList(Of String, List(Of clsC1ChartHelper.DataPoint))
+        slXYPointsForChartCategory = New SortedList(Of String, List(Of clsC1ChartHelper.ClXY))
 
         For iy = 0 To _seriesValues.Count - 1
             sCategory = _seriesValues.Keys(iy)
@@ -130,11 +130,11 @@ Partial Public Class frmRGSalesAndWagesGraphs
             ' A key with no matching rows gets no point list.
             If dr.Length > 0 Then
                 If slXYPointsForChartCategory.ContainsKey(sCategory) = False Then
-                    slXYPointsForChartCategory.Add(sCategory, New List(Of clsC1ChartHelper.DataPoint))
+                    slXYPointsForChartCategory.Add(sCategory, New List(Of clsC1ChartHelper.ClXY))
                 End If
 
                 For ixdr = 0 To dr.Length - 1
-                    clXY = New clsC1ChartHelper.DataPoint
+                    clXY = New clsC1ChartHelper.ClXY
                     If sCategory.EndsWith(GetResourceString(581370)) Then
                         clXY.XValue = dr(ixdr)("datecol")
                         ' A DBNull value plots as 0.

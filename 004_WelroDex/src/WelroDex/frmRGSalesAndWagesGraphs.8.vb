@@ -52,7 +52,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
         For SiteCurrentScoreCount = 0 To _siteSelection.SelectedSitesList(False).Count - 1
             SiteName = _siteSelection.SelectedSitesList(False).Keys(SiteCurrentScoreCount)
             SiteData = New clsSiteFiles(SiteName, GarviDex, Access, Nothing)
-            SiteSettings = SiteData.SiteSettings_V1
+            SiteSettings = SiteData.Site_GarviDex
             GlobalSettings = SiteData.Site_GlobalSettings_V1
             SpreadAmountPerDay = 0
             ' With no spread set, both the daily amount and the remainder stay at zero.

@@ -83,7 +83,7 @@ Partial Public Class frmRGSiteListSelection
         SqlCmd &= StringTable.StringTable.GetMessageText(16844)
         SqlCmd &= StringTable.StringTable.GetMessageText(534852)
 
-        Dim DT1 As DataTable = modSportal.Load_SportalTable(SqlCmd)
+        Dim DT1 As DataTable = modSportal.Get_SportalTable(SqlCmd)
 
         If DT1 Is Nothing Then GoTo lnDone
         If DT1.Rows.Count <= 0 Then GoTo lnDone

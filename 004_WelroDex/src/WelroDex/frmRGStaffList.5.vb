@@ -42,7 +42,7 @@ Partial Public Class frmRGStaffList
             dblRate = 0
             ' The level looked up is the adjusted one from FetchPayLevel, matched within the
             ' employee's pay group.
-            LevelIndex = mPayLevels.Find(FetchPayLevel(Employee.PayLevelAdjust, Employee.PayLevelAdjustDate, _qualifications, Employee.PayLevel), Employee.PayGroup, "")
+            LevelIndex = mPayLevels.IndexOf(FetchPayLevel(Employee.PayLevelAdjust, Employee.PayLevelAdjustDate, _qualifications, Employee.PayLevel), Employee.PayGroup, "")
 
             If LevelIndex <> -1 Then
                 With mPayLevels(LevelIndex)

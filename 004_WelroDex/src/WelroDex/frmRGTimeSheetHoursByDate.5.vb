@@ -29,7 +29,7 @@ Partial Public Class frmRGTimeSheetHoursByDate
         lbToilBanked.Columns.Add("")
         lbToilPaidRoles.Columns.Add("")
 
-        objPayGroup = New clsSiteFiles(Username, _comodFiles.GarviDex, _comodFiles.Access, Nothing).Site_Groups_V1(Me).Current
+        objPayGroup = New clsSiteFiles(Username, _comodFiles.GarviDex, _comodFiles.Access, Nothing).Site_PayGroups(Me).Current
 
         lbAnnualLeaveCodes.HeaderStyle = ColumnHeaderStyle.None
         lbSickLeaveCodes.HeaderStyle = ColumnHeaderStyle.None

@@ -1,5 +1,5 @@
 Imports SolriNia.Core
-Imports ClickSend
+Imports WelroDex.ClickSend
 Imports WelroDex.RosterUtilsv2_0
 Imports ObsaTo.Core.EasyBinary
 
@@ -22,7 +22,7 @@ Partial Public Class frmSMSSend
         Dim LeadingStaffCode As String
 
         ' Cleared first so that changing the date does not add rows twice.
-        Me.lsvCheckedConversations.Items.Clear()
+        Me.lvwMain.Items.Clear()
         sllCurrentRosterDate = CDate(cboRoster.SelectedItem)
         SecondWeekOfFortnight = False
         hoursRoster = New clHoursRoster
@@ -104,7 +104,7 @@ Partial Public Class frmSMSSend
         Me.cboPublishDate.SelectedIndex = 0 'set the selected item to the first index
         ProcessRosterDateChange()
         ' Items are added in roster row order, so the list is sorted again after each rebuild.
-        Me.lsvCheckedConversations.Sort()
+        Me.lvwMain.Sort()
     End Sub
 
     Public Overridable Function IncludethisEmployee(ByVal StaffIndex As Integer) As Boolean
@@ -121,9 +121,9 @@ Partial Public Class frmSMSSend
 
             DeptList = Global.RosterRules2.StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, StaffCode)
             IncludeList = New List(Of String)
-            HighestItem = Me.Ucvc1.SelectedItems.Count - 1
+            HighestItem = Me.cmbChkDepts.SelectedItems.Count - 1
             For LaV As Integer = 0 To HighestItem
-                IncludeList.Add(Me.Ucvc1.SelectedItems(LaV).ToString)
+                IncludeList.Add(Me.cmbChkDepts.SelectedItems(LaV).ToString)
             Next
 
             ' A staff member is kept if any of their departments is among the selected ones.
@@ -142,15 +142,15 @@ Partial Public Class frmSMSSend
 
     Private Sub CheckAllListItems(sender As Object, e As EventArgs)
         Dim T As Integer
-        For T = 0 To lsvCheckedConversations.Items.Count - 1
-            lsvCheckedConversations.Items.Item(T).Checked = True
+        For T = 0 To lvwMain.Items.Count - 1
+            lvwMain.Items.Item(T).Checked = True
         Next
     End Sub
 
     Private Sub UncheckAllListItems(sender As Object, e As EventArgs)
         Dim T As Integer
-        For T = 0 To lsvCheckedConversations.Items.Count - 1
-            lsvCheckedConversations.Items.Item(T).Checked = False
+        For T = 0 To lvwMain.Items.Count - 1
+            lvwMain.Items.Item(T).Checked = False
         Next
     End Sub
 
@@ -159,11 +159,11 @@ Partial Public Class frmSMSSend
         Dim ReterunThis As SMSMessage = New SMSMessage("", txtMessage.Text)
         Dim LastIndex As Integer
         Dim LastListItem As Integer
-        LastIndex = Me.lsvCheckedConversations.Items.Count - 1
+        LastIndex = Me.lvwMain.Items.Count - 1
         Dim LaV As Integer
         For LaV = 0 To LastIndex
 
-            LastListItem = Me.lsvCheckedConversations.Items(LaV).SubItems.Count - 1
+            LastListItem = Me.lvwMain.Items(LaV).SubItems.Count - 1
             Dim SecondLine As Integer = 0
             For SecondLine = 0 To LastListItem
                 ' Only sub-item 1 (message text) and sub-item 2 (usage count) are rewritten; every
@@ -172,10 +172,10 @@ Partial Public Class frmSMSSend
                     If SecondLine <> 2 Then
                         GoTo lNextLine
                     End If
-                    lsvCheckedConversations.Items(LaV).SubItems.Item(SecondLine).Text = CStr(ReterunThis.UsageCount)
+                    lvwMain.Items(LaV).SubItems.Item(SecondLine).Text = CStr(ReterunThis.UsageCount)
                     GoTo lNextLine
                 End If
-                lsvCheckedConversations.Items(LaV).SubItems.Item(SecondLine).Text = ReterunThis.Message
+                lvwMain.Items(LaV).SubItems.Item(SecondLine).Text = ReterunThis.Message
 
 lNextLine:
             Next

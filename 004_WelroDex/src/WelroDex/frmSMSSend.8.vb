@@ -1,4 +1,4 @@
-Imports ClickSend
+Imports WelroDex.ClickSend
 
 Namespace WelroDex
 Partial Public Class frmSMSSend

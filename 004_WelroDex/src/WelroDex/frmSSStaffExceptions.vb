@@ -171,9 +171,9 @@ Public Class frmSSStaffExceptions
             Application.DoEvents()
 
             If SMIdx = 0 Then
-                StaffList = RosterSyncHelpers.ReadStaffListForSiteEx(thisSite.Sitecode)
+                StaffList = RosterSyncHelpers.GetStaffList(thisSite.Sitecode)
             Else
-                StaffList = RosterSyncHelpers.ReadStaffListForSiteEx(SiteMappings(SMIdx).Sitecode)
+                StaffList = RosterSyncHelpers.GetStaffList(SiteMappings(SMIdx).Sitecode)
             End If
 
 RestartProc:
@@ -230,7 +230,7 @@ RestartProc:
 
                     ' SMIdx is still 0 on this pass, so these rows never get the other-site label,
                     ' even when SiteMappings(0) is a different site.
-                    StaffList = RosterSyncHelpers.ReadStaffListForSiteEx(SiteMappings(SMIdx).Sitecode)
+                    StaffList = RosterSyncHelpers.GetStaffList(SiteMappings(SMIdx).Sitecode)
                     Restarted = True
                     GoTo RestartProc
 

@@ -9,11 +9,11 @@ Partial Public Class frmSalesSettings
     ' Reload local options first so that fields this form does not touch keep their values when
     ' WriteLocOpts saves them below.
     ReadLocOpts(Me, "", "")
-    LocOpts.UsingRalderex = chkUseExternalSales.Checked
+    LocOpts.UsingRalderex = chkLoadExternalSales.Checked
 
     ' Both UsingRalderex and ProcessSalesOnThisPC follow the same checkbox, so saving always leaves
     ' them equal.
-    LocOpts.ProcessSalesOnThisPC = chkUseExternalSales.Checked
+    LocOpts.ProcessSalesOnThisPC = chkLoadExternalSales.Checked
     If Not (cbSalesType.SelectedValue = enmSalesType.MYOB) Then
       LocOpts.RalderexServerName = txtServerName.Text
     Else
@@ -30,7 +30,7 @@ Partial Public Class frmSalesSettings
       .PosInterfaceType = cbSalesType.SelectedValue
       If Not (cbSalesType.SelectedValue = enmSalesType.MYOB) Then
         .ServerName = Trim(txtServerName.Text)
-        .Credentials.LoginName = txtUsername.Text
+        .Credentials.Username = txtUsername.Text
         .Credentials.Password = txtPassword.Text
       Else
         .ServerName = CStr(CallByName(cbCompanyFiles.SelectedItem, StringTable.StringTable.GetMessageText(29224), CallType.Get))
@@ -40,14 +40,14 @@ Partial Public Class frmSalesSettings
 
       GlobalSettings.UsingPOSInterface = chkEnableInterface.Checked
 
-      GlobalSettings.POSInterfaceSettings.UseThisMSP = _ctlMSPSelection.Item(False)
+      GlobalSettings.POSInterfaceSettings.UsingAPI = chkUseAPI.Item(False)
       GlobalSettings.POSInterfaceSettings.StoreID = txtStoreID.Text
 
       If GlobalSettings.POSInterfaceSettings.PosInterfaceType = enmSalesType.DOSHII Then
-        GlobalSettings.POSInterfaceSettings.VenueID = txtVenueID.Text
+        GlobalSettings.POSInterfaceSettings.StoreID = txtVenueID.Text
       ElseIf GlobalSettings.POSInterfaceSettings.PosInterfaceType = enmSalesType.HANDL Then
-        GlobalSettings.POSInterfaceSettings.VenueID = txtVenueID.Text
-        GlobalSettings.POSInterfaceSettings.Credentials.LoginName = txtClientID.Text
+        GlobalSettings.POSInterfaceSettings.StoreID = txtVenueID.Text
+        GlobalSettings.POSInterfaceSettings.Credentials.Username = txtClientID.Text
         GlobalSettings.POSInterfaceSettings.Credentials.Password = txtSecret.Text
       End If
     End With
@@ -96,7 +96,7 @@ Partial Public Class frmSalesSettings
         End If
       End If
 
-      chkUseExternalSales.Checked = LocOpts.ProcessSalesOnThisPC
+      chkLoadExternalSales.Checked = LocOpts.ProcessSalesOnThisPC
 
       ' This is recalculated on every load and is true only when both cost-centre flags are set,
       ' so any saved value is ignored.
@@ -109,7 +109,7 @@ Partial Public Class frmSalesSettings
 
       If GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.UsesCostCentres Then
         lblDeptdef.Text = Replace(lblDeptdef.Text, StringTable.StringTable.GetMessageText(44968), StringTable.StringTable.GetMessageText(383162))
-        lblDeptLinking.Text = CStr(lblDeptLinking.Text).Replace(StringTable.StringTable.GetMessageText(44968), StringTable.StringTable.GetMessageText(383162))
+        lblDeptLink.Text = CStr(lblDeptLink.Text).Replace(StringTable.StringTable.GetMessageText(44968), StringTable.StringTable.GetMessageText(383162))
         tpDeptLinking.Text = Replace(tpDeptLinking.Text, StringTable.StringTable.GetMessageText(44968), StringTable.StringTable.GetMessageText(383162))
       End If
 
@@ -124,19 +124,19 @@ Partial Public Class frmSalesSettings
       End If
     Else
       txtServerName.Text = GlobalSettings.POSInterfaceSettings.ServerName
-      txtUsername.Text = GlobalSettings.POSInterfaceSettings.Credentials.LoginName
+      txtUsername.Text = GlobalSettings.POSInterfaceSettings.Credentials.Username
       txtPassword.Text = GlobalSettings.POSInterfaceSettings.Credentials.Password
     End If
 
     txtPharmacyCode.Text = GlobalSettings.POSInterfaceSettings.StoreCode
-    _ctlMSPSelection.Item(False) = GlobalSettings.POSInterfaceSettings.UseThisMSP
+    chkUseAPI.Item(False) = GlobalSettings.POSInterfaceSettings.UsingAPI
     txtStoreID.Text = GlobalSettings.POSInterfaceSettings.StoreID
 
     If GlobalSettings.POSInterfaceSettings.PosInterfaceType = enmSalesType.DOSHII Then
-      txtVenueID.Text = GlobalSettings.POSInterfaceSettings.VenueID
+      txtVenueID.Text = GlobalSettings.POSInterfaceSettings.StoreID
     ElseIf GlobalSettings.POSInterfaceSettings.PosInterfaceType = enmSalesType.HANDL Then
-      txtVenueID.Text = GlobalSettings.POSInterfaceSettings.VenueID
-      txtClientID.Text = GlobalSettings.POSInterfaceSettings.Credentials.LoginName
+      txtVenueID.Text = GlobalSettings.POSInterfaceSettings.StoreID
+      txtClientID.Text = GlobalSettings.POSInterfaceSettings.Credentials.Username
       txtSecret.Text = GlobalSettings.POSInterfaceSettings.Credentials.Password
     End If
   End Sub

@@ -159,7 +159,7 @@ Partial Public Class frmSalesSettings
         ' Typed text is used only when nothing is checked.
         If NewLookObject.Count = 0 Then
             If Not noCollision(toBusUnit, sdept) Then Exit Sub
-            _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.AddDeptToUnit(toBusUnit, sdept)
+            _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.AddUnitToDept_Or_CC(toBusUnit, sdept)
             GetCurrentUnitsListBox(Me).Items.Add(sdept)
             GetPosUnitTextBox(Me).Text = ""
             SelectControl(GetPosUnitTextBox(Me))
@@ -170,7 +170,7 @@ Partial Public Class frmSalesSettings
                 sdept = CStr(NewLookObject(i)).Replace(StringTable.StringTable.GetMessageText(383246), "").Replace(GetResourceString(383262), "")
                 ' Entries that collide are skipped without a message.
                 If noCollision(toBusUnit, sdept) Then
-                    _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.AddDeptToUnit(toBusUnit, sdept)
+                    _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.AddUnitToDept_Or_CC(toBusUnit, sdept)
                     GetCurrentUnitsListBox(Me).Items.Add(sdept)
                     GetPosUnitTextBox(Me).Text = ""
                     SelectControl(GetPosUnitTextBox(Me))
@@ -190,7 +190,7 @@ Partial Public Class frmSalesSettings
         Dim checkedcounter As Integer = GetCurrentUnitsListBox(Me).CheckedItems.Count - 1
         For q As Integer = 0 To checkedcounter
             sdept = GetCurrentUnitsListBox(Me).CheckedItems(q).ToString
-            _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.RemoveDeptFromUnit(toBusUnit, sdept)
+            _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.RemoveUnitFromDept_Or_CC(toBusUnit, sdept)
         Next
         ShowUnits(toBusUnit)
         ScanForPosUnits()

@@ -13,13 +13,13 @@ Partial Public Class frmSalesSettings
         RemoveHandler cmbDepttoLink.SelectedIndexChanged, AddressOf cmbDepttoLink_SelectedIndexChanged
         tmpCLDept = _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping
         With Me
-            ControlHelpers.ControlHelper.SuspendDrawing(lbCurrentUnits)
+            ControlTools.ControlLayout.SuspendDrawing(lbCurrentUnits)
             lbCurrentUnits.Items.Clear()
             ' An empty department gives a limit of -1, so the loop adds nothing and the list stays
             ' empty.
-            LimitCounter = tmpCLDept.Item(uDept).Count - 1
+            LimitCounter = tmpCLDept.PosUnitsFor(uDept).Count - 1
             For uCounter = 0 To LimitCounter
-                lbCurrentUnits.Items.Add(tmpCLDept.Item(uDept).Item(uCounter))
+                lbCurrentUnits.Items.Add(tmpCLDept.PosUnitsFor(uDept).Item(uCounter))
             Next
             lbCurrentUnits.PerformLayout()
             tmpCLDept = Nothing
@@ -102,7 +102,7 @@ Partial Public Class frmSalesSettings
     Public Sub MakeDummyBluizeData()
         If Debugger.IsAttached Then
             Dim x As POSSalesSettings.clDeptCCPosUnitMapping = _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping
-            x.InitDummyData()
+            x.Clear()
             x.AddUnitToDept_Or_CC("DEPT-TEST", "UNIT-0")
             x.AddUnitToDept_Or_CC("DEPT-TEST", "UNIT-1")
             x.AddUnitToDept_Or_CC("DEPT-OTHER", "Add-Me-Too-To-Dept")
@@ -122,11 +122,11 @@ Partial Public Class frmSalesSettings
 
     Public Overridable Sub SetSize(ByVal ForType As WelroDex.modEnums.enmSalesType)
         Dim h As Integer
-        ControlHelpers.ControlHelper.SuspendDrawing(Me)
+        ControlTools.ControlLayout.SuspendDrawing(Me)
         ' The department panel only shows for BLUIZE when sales are split by department, either at
         ' site level or through GarviDex.
         If ForType = modEnums.enmSalesType.BLUIZE AndAlso (_comodFiles.SiteSettings.SiteLevelSalesByDepartment OrElse _comodFiles.GarviDex.SeparateSalesByDepartment) Then
-            Me.pnlDepartments.Visible = True
+            Me.pnldeptlinks.Visible = True
             If AppSettings.ControlHelpers.CaptureInProgress Then
                 Me.Size = New Size(1173, 951)
             Else
@@ -135,7 +135,7 @@ Partial Public Class frmSalesSettings
             End If
             Me.PerformLayout()
         Else
-            Me.pnlDepartments.Visible = False
+            Me.pnldeptlinks.Visible = False
             If AppSettings.ControlHelpers.CaptureInProgress Then
                 Me.Size = New Size(1173, 427)
             Else
@@ -145,7 +145,7 @@ Partial Public Class frmSalesSettings
             If Not AppSettings.ControlHelpers.CaptureInProgress Then
                 ' Height fits the grid, buttons and visible panels plus 80. For example, grid 200,
                 ' buttons 40 and panels of 100 and 60 give 480, replacing the 600 set above.
-                h = Me.searchGrid.Height + Me.pnlButtons.Height
+                h = Me.tcDepts.Height + Me.pnlButtons.Height
                 For Each ctrl In Me.pnlSettings.Controls
                     If TypeOf ctrl Is Panel AndAlso ctrl.Visible Then
                         h += ctrl.Height
@@ -154,7 +154,7 @@ Partial Public Class frmSalesSettings
                 h += 80
                 Me.Height = h
             End If
-            ControlHelpers.ControlHelper.ResumeDrawing(Me)
+            ControlTools.ControlLayout.ResumeDrawing(Me)
         End If
     End Sub
 
@@ -193,7 +193,7 @@ Partial Public Class frmSalesSettings
     End Sub
 
     Private Sub ToggleButtonsEnabled(ByVal sender As Object, ByVal e As System.EventArgs)
-        Me.pnlSettings.Enabled = Me.cbEnablePosInterface.Checked
+        Me.pnlSettings.Enabled = Me.chkEnableInterface.Checked
     End Sub
 
 End Class

@@ -48,13 +48,13 @@ Partial Public Class frmSalesSettings
         Dim Sql As String = StringTable.StringTable.GetMessageText(383964) & FromDate & StringTable.StringTable.GetMessageText(154860) & ToDate & StringTable.StringTable.GetMessageText(32296)
 
         Try
-            Dim TestTable As DataTable = ut.GetDataSet(Nothing, Sql, con).Tables(0)
+            Dim TestTable As DataTable = ut.GetDataSet(Nothing, Sql, con, False).Tables(0)
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
         End Try
 
-        Dim SalesTable As DataTable = ut.GetDataSet(Nothing, Sql, con).Tables(0)
+        Dim SalesTable As DataTable = ut.GetDataSet(Nothing, Sql, con, False).Tables(0)
         Dim TillName As String
         Dim CompanyFile As String
 
@@ -89,9 +89,9 @@ Partial Public Class frmSalesSettings
         If _tillList.Count = 0 AndAlso _companyFileList.Count = 0 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(384024), MsgBoxStyle.OkOnly, Nothing)
             cmbTills.Visible = False
-            lblCmbTills.Visible = False
+            lblforCmb.Visible = False
             txtPosUnit.Left = cmbTills.Left
-            lblTills.Left = txtPosUnit.Left
+            lblForTxtTill.Left = txtPosUnit.Left
             Exit Sub
         End If
 
@@ -151,7 +151,7 @@ Partial Public Class frmSalesSettings
             .ServerName = Trim(txtServerName.Text)
         End With
 
-        Me._comodFiles.GlobalSettings.UsingPOSInterface = chkScanForPosUnits.Checked
+        _comodFiles.GlobalSettings.UsingPOSInterface = chkEnableInterface.Checked
 
         ' During a capture, a waiting overlay is shown instead of the wait cursor.
         If Not ControlHelpers.CaptureInProgress Then
@@ -200,7 +200,7 @@ Partial Public Class frmSalesSettings
         Dim TillItem As String
         Dim FileItem As String
 
-        PosUnitDept = Me._comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping
+        PosUnitDept = _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping
 
         ' Repeat the mapped-unit filtering so callers outside the scan also see only unmapped
         ' units.

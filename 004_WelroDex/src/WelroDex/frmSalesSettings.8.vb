@@ -59,7 +59,7 @@ Partial Public Class frmSalesSettings
             ' Clearing the items also resets SelectedIndex to -1, so no file stays selected if
             ' none matches the saved name.
             cbCompanyFiles.Items.Clear()
-            For records As Integer = 0 To modMYOBAPI.CompanyFiles.Length - 1
+            For records As Integer = 0 To modMYOBAPI.CompanyFiles.Count - 1
                 ' Items.Add returns the index where the item was placed, which is what
                 ' SelectedIndex needs. With Sorted on, that index can differ from records.
                 Dim InsertionPoint As Integer = cbCompanyFiles.Items.Add(modMYOBAPI.CompanyFiles(records))

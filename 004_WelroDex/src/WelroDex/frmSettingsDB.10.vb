@@ -2,6 +2,27 @@ Namespace WelroDex
 Partial Public Class frmSettingsDB
     Inherits System.Windows.Forms.Form
 
+    ' The three parts of the registry key under which the payroll program keeps its column
+    ' settings: the software root, the extra segment on a 64-bit system, and the program's own
+    ' path. The same key is read through these message ids by the other payroll setup code.
+    Private Shared ReadOnly Property Attache_Reg_Intro As String
+        Get
+            Return StringTable.StringTable.GetMessageText(260792)
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property Is64Bit As String
+        Get
+            Return StringTable.StringTable.GetMessageText(260852)
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property Attache_Reg_Outro As String
+        Get
+            Return StringTable.StringTable.GetMessageText(260880)
+        End Get
+    End Property
+
     Private Sub OpenPayrollForm(sender As Object, e As System.EventArgs)
 
         ' Only the Attaché single-file format gets its own dialog. Every other format opens
@@ -91,10 +112,10 @@ Partial Public Class frmSettingsDB
 
     Private Sub LoadConnectionList(sender As Object, e As EventArgs)
 
-        Me.lblConnect.Enabled = Me.optEnterprise.Checked
-        Me.cboConnect.Enabled = Me.optEnterprise.Checked
+        Me.lblConnect.Enabled = Me.chkEnterprise.Checked
+        Me.cboConnect.Enabled = Me.chkEnterprise.Checked
 
-        If Me.optEnterprise.Checked Then
+        If Me.chkEnterprise.Checked Then
             ' Enterprise mode drops the first list entry, which the other branch uses for the
             ' blank choice.
             Me.cboConnect.Items.RemoveAt(0)

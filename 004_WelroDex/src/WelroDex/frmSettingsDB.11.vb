@@ -64,7 +64,7 @@ Partial Public Class frmSettingsDB
         ' Update MYOB settings object if one has been created
         If mMappings IsNot Nothing Then
             ' The computer IP has no global option, so it is stored only in mMappings.
-            mMappings.MYOB.RemoteIPAddress = Me.txtMYOBComputerIP.Text
+            mMappings.MYOB.RemoteIPAddress = Me.txtMYOBIP.Text
         End If
     End Sub
 
@@ -91,7 +91,7 @@ Partial Public Class frmSettingsDB
     Private Sub LoadMyobUserId(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Update MYOB settings object if one has been created
         If IsInitializing AndAlso mMappings IsNot Nothing Then
-            mMappings.MYOB.UserID = If(CType(GetMyobIpGroup(Me), uctGroupCheck)(False), Me.txtMYOBComputerIP.Text, "")
+            mMappings.MYOB.UserID = If(CType(GetMyobIpGroup(Me), uctGroupCheck)(False), Me.txtMYOBIP.Text, "")
         End If
     End Sub
 

@@ -12,6 +12,7 @@ Partial Class frmSettingsDB
     Public WithEvents lblUserId As System.Windows.Forms.Label
     Public WithEvents cboDriver As System.Windows.Forms.ComboBox
     Public WithEvents cboConnect As System.Windows.Forms.ComboBox
+    Public WithEvents butPickSite As System.Windows.Forms.Button
     Public WithEvents lblDriver As System.Windows.Forms.Label
     Public WithEvents lblConnect As System.Windows.Forms.Label
     Public WithEvents txtUserID As System.Windows.Forms.TextBox

@@ -47,7 +47,7 @@ Partial Public Class frmSettingsDB
         If _comodFiles.GarviDex Is Nothing Then Exit Sub
         ' This exit and the one above both return before any format-specific setup. In that case
         ' even the hourly-update radio is left unchecked.
-        If AppSettings.ControlHelpers.IsCompactView Then Exit Sub
+        If AppSettings.ControlHelpers.CaptureInProgress Then Exit Sub
 
         ' The hourly-update option is checked before visibility is decided, so a choice is
         ' selected even when the synch group ends up hidden.

@@ -22,8 +22,8 @@ Namespace WelroDex
             End If
             existing = mMappings.MYOB
 
-            rdoPremier.Checked = existing.UsePremier
-            rdoEnterprise.Checked = existing.UseEnterprise
+            chkPremier.Checked = existing.UsePremier
+            chkEnterprise.Checked = existing.UseEnterprise
 
             ' If the connect type cannot be read or set, the first entry is used.
             Try
@@ -34,7 +34,7 @@ Namespace WelroDex
 
             ' With neither Premier nor Enterprise chosen, the first connect type is forced even if
             ' a saved one was shown.
-            If Not rdoPremier.Checked AndAlso Not rdoEnterprise.Checked Then
+            If Not chkPremier.Checked AndAlso Not chkEnterprise.Checked Then
                 cboConnect.SelectedIndex = 0
             End If
 
@@ -137,17 +137,17 @@ Namespace WelroDex
             ' then DoNotUpdateHourlyRates.
             If _comodMain.UsingXero(mRunningParallel) Then
                 If existing.UpdateRatesInXero Then
-                    optUpdateHourlyRates.Checked = True
+                    radUpdateHourly.Checked = True
                 Else
-                    optDoNotUpdateRates.Checked = True
+                    radNoUpdateOrCheckHourly.Checked = True
                 End If
             ElseIf existing.OnlyCheckHourlyRates Then
                 radOnlyCheckHourly.Checked = True
-                chkNoNegOneTS.Checked = existing.NoNegOneTS
+                chkNoNegOne.Checked = existing.NoNegOneTS
             ElseIf existing.DoNotUpdateHourlyRates Then
-                optDoNotUpdateRates.Checked = True
+                radNoUpdateOrCheckHourly.Checked = True
             Else
-                optUpdateHourlyRates.Checked = True
+                radUpdateHourly.Checked = True
             End If
 
             ' Drivers are the value names under a registry key. If the key is missing, OpenSubKey
@@ -181,19 +181,19 @@ Namespace WelroDex
                 Case modEnums.enmPayrollFormat.RECKON_HOSTED, modEnums.enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE
                     chkByDepartment.Visible = mbAllowJobCosting
                     chkByRole.Visible = mbAllowJobCosting
-                    optByDepartment.Visible = False
+                    radByDepartment.Visible = False
                     radByRole.Visible = False
                 Case modEnums.enmPayrollFormat.MYOB_ADVANCED_API
                     ' For MYOB Advanced the job-costing check boxes and the option buttons depend
                     ' on the same status test, so they are shown in opposite cases.
                     chkByDepartment.Visible = mbAllowJobCosting AndAlso existing.TimesheetStatus = CStr(LookUpById(156234))
                     chkByRole.Visible = mbAllowJobCosting AndAlso existing.TimesheetStatus = CStr(LookUpById(156234))
-                    optByDepartment.Visible = existing.TimesheetStatus <> CStr(LookUpById(156234))
+                    radByDepartment.Visible = existing.TimesheetStatus <> CStr(LookUpById(156234))
                     radByRole.Visible = existing.TimesheetStatus <> Global.StringTable.StringTable.GetMessageText(156234)
                 Case modEnums.enmPayrollFormat.VIEWPOINT
                     chkByDepartment.Visible = mbAllowJobCosting
                     chkByRole.Visible = mbAllowJobCosting
-                    optByDepartment.Visible = False
+                    radByDepartment.Visible = False
                     radByRole.Visible = False
                 ' Other formats hide only the check boxes. The option buttons keep their designed
                 ' visibility.
@@ -205,14 +205,14 @@ Namespace WelroDex
             chkPrompt.Checked = existing.PromptCred
             ' The box is the inverse of AllocTSToDay.
             chkAllocMYOBStartPeriod.Checked = Not existing.AllocTSToDay
-            grpJobCosting(False) = existing.ByDepartment OrElse existing.ByRole
+            chkJobCosting(False) = existing.ByDepartment OrElse existing.ByRole
 
-            optByDepartment.Checked = existing.ByDepartment
+            radByDepartment.Checked = existing.ByDepartment
             radByRole.Checked = existing.ByRole
             ' With neither flag saved, the department option is checked so one option is selected.
             ' The check boxes below still follow the saved flags.
             If Not existing.ByDepartment AndAlso Not existing.ByRole Then
-                optByDepartment.Checked = True
+                radByDepartment.Checked = True
             End If
 
             chkByDepartment.Checked = existing.ByDepartment
@@ -221,30 +221,30 @@ Namespace WelroDex
             txtDefaultTrack.Text = existing.DefaultJobCode
             chkXeroManual(False) = existing.UseManualXeroAuth
             chkXeroFullManual.Checked = existing.UseFullManualXeroAuth
-            chkPostXeroDirect.Checked = existing.CreateXeroEntriesIndividually
+            chkXeroIndividually.Checked = existing.CreateXeroEntriesIndividually
 
-            grpRemoteIPAddress(False) = Not existing.UseMYOBCloud
+            chkMYOBIP(False) = Not existing.UseMYOBCloud
             ' An empty saved address shows a looked-up default.
-            txtRemoteIPAddress.Text = If(existing.RemoteIPAddress = "", CStr(LookUpById(261492)), existing.RemoteIPAddress)
+            txtMYOBIP.Text = If(existing.RemoteIPAddress = "", CStr(LookUpById(261492)), existing.RemoteIPAddress)
 
             ' Local options are read first because the next line uses LocOpts.
             _comodSerialise.ReadLocOpts(Me, "", "")
             chkStoreCredentialsGlobally.Checked = _comodFiles.LocOpts.StorePayrollCredentialsGlobally
-            txtUser.Text = _comodMain.GetUserIdForPayrollSystem(mMappings.MYOB)
-            txtPass.Text = _comodMain.GetPasswordForPayrollSystem(mMappings.MYOB)
-            txtMYOBEmail.Text = GetMyobEmail(mMappings.MYOB)
-            txtMYOBPassword.Text = GetMyobPassword(mMappings.MYOB)
+            txtUserID.Text = _comodMain.GetUserIdForPayrollSystem(mMappings.MYOB)
+            txtPassword.Text = _comodMain.GetPasswordForPayrollSystem(mMappings.MYOB)
+            txtMyMYOBEmail.Text = GetMyobEmail(mMappings.MYOB)
+            txtMyMYOBPassword.Text = GetMyobPassword(mMappings.MYOB)
 
             chkMaxTimeoutMYOB(False) = existing.EnableTimeout
             ' Saved values above 3000 show as 3000; for example, 5000 shows as 3000.
-            nudTimeout.Value = If(existing.RequestTimeoutSeconds > 3000, 3000, existing.RequestTimeoutSeconds)
-            grpSplitTimesheetBatches(False) = existing.EnableTimesheetBatchOverride
+            updMaxTimeoutMYOB.Value = If(existing.RequestTimeoutSeconds > 3000, 3000, existing.RequestTimeoutSeconds)
+            chkSplitTimesheetBatches(False) = existing.EnableTimesheetBatchOverride
             ' This reads the group state set on the line above, so the two lines must stay in this
             ' order. With the override off, 50 is shown.
-            nudBatchSize.Value = If(grpSplitTimesheetBatches(False), existing.SplitTimesheetBatches, 50)
+            updSplitTimesheetBatches.Value = If(chkSplitTimesheetBatches(False), existing.SplitTimesheetBatches, 50)
 
             chkEnableServiceItems.Checked = existing.EmpJobCost
-            chkSupplier.Checked = existing.EnableSuppliers
+            chkEnableSuppliers.Checked = existing.EnableSuppliers
 
             If _comodMain.UsingXero(mRunningParallel) Then
                 cbTimesheetStatus.Visible = True

@@ -37,7 +37,7 @@ Partial Public Class frmSettingsDB
         cmyob = mMappings.MYOB
 
         cmyob.UsePremier = chkPremier.Checked
-        cmyob.UseEnterprise = radEnt.Checked
+        cmyob.UseEnterprise = chkEnterprise.Checked
         cmyob.PremierConnectType = cboConnect.Text
 
         ' The list is rebuilt on every save, so sites no longer in the list view are dropped and
@@ -80,13 +80,13 @@ Partial Public Class frmSettingsDB
             cmyob.CompanyFiles.Add(cofile)
         Next i
 
-        cmyob.Driver = cboPayDriver.Text
+        cmyob.Driver = cboDriver.Text
 
         If _comodMain.UsingXero(mRunningParallel) Then
-            cmyob.UpdateRatesInXero = radUpdateHourlyRates.Checked
+            cmyob.UpdateRatesInXero = radUpdateHourly.Checked
         Else
-            cmyob.DoNotUpdateHourlyRates = radDontUpdateHourlyRates.Checked
-            cmyob.OnlyCheckHourlyRates = radOnlyCheckHourlyRates.Checked
+            cmyob.DoNotUpdateHourlyRates = radNoUpdateOrCheckHourly.Checked
+            cmyob.OnlyCheckHourlyRates = radOnlyCheckHourly.Checked
         End If
 
         ' QuickBooks and the Reckon hosted formats always set this flag, whatever the checkbox
@@ -94,7 +94,7 @@ Partial Public Class frmSettingsDB
         If mPayrollFormat = enmPayrollFormat.QUICKBOOKS OrElse mPayrollFormat = enmPayrollFormat.RECKON_HOSTED OrElse mPayrollFormat = enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE Then
             cmyob.NoNegOneTS = True
         Else
-            cmyob.NoNegOneTS = chkNoNegOneTS.Checked
+            cmyob.NoNegOneTS = chkNoNegOne.Checked
         End If
 
         ' This comes after the rate choices so that HR3 always ends up neither updating nor
@@ -165,7 +165,7 @@ Partial Public Class frmSettingsDB
         End If
 
         ' With no status selected this stores Nothing.
-        cmyob.TimesheetStatus = CStr(cboStatus.SelectedItem)
+        cmyob.TimesheetStatus = CStr(cboTimesheetStatus.SelectedItem)
         cmyob.EmpJobCost = chkEnableServiceItems.Checked
         cmyob.EnableSuppliers = chkEnableSuppliers.Checked
         cmyob = Nothing
@@ -174,7 +174,7 @@ Partial Public Class frmSettingsDB
 
         If chkPremier.Checked Then
             ds.MYOBEdition = MYOBEdition.PREMIER
-        ElseIf radEnt.Checked Then
+        ElseIf chkEnterprise.Checked Then
             ds.MYOBEdition = MYOBEdition.ENTERPRISE
         Else
             ds.MYOBEdition = MYOBEdition.PLUS
@@ -254,19 +254,19 @@ Partial Public Class frmSettingsDB
         ds.Auth.Username = txtUserID.Text
         ds.Auth.Password = txtPassword.Text
 
-        ds.Driver = cboPayDriver.Text
+        ds.Driver = cboDriver.Text
 
         ' Xero offers only update or no update. For other formats, not updating outranks check
         ' only, and update is the fallback.
         If _comodMain.UsingXero(mRunningParallel) Then
-            If radUpdateHourlyRates.Checked Then
+            If radUpdateHourly.Checked Then
                 ds.RateTreatment = DBRateTreatment.UPDATE
             Else
                 ds.RateTreatment = DBRateTreatment.NO_UPDATE_OR_CHECK
             End If
-        ElseIf radDontUpdateHourlyRates.Checked Then
+        ElseIf radNoUpdateOrCheckHourly.Checked Then
             ds.RateTreatment = DBRateTreatment.NO_UPDATE_OR_CHECK
-        ElseIf radOnlyCheckHourlyRates.Checked Then
+        ElseIf radOnlyCheckHourly.Checked Then
             ds.RateTreatment = DBRateTreatment.CHECK_ONLY
         Else
             ds.RateTreatment = DBRateTreatment.UPDATE
@@ -280,7 +280,7 @@ Partial Public Class frmSettingsDB
         If mPayrollFormat = enmPayrollFormat.QUICKBOOKS OrElse mPayrollFormat = enmPayrollFormat.RECKON_HOSTED OrElse mPayrollFormat = enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE Then
             ds.NoNegOneTS = True
         Else
-            ds.NoNegOneTS = chkNoNegOneTS.Checked
+            ds.NoNegOneTS = chkNoNegOne.Checked
         End If
 
         ds.AllocTSToStartOfPeriod = chkAllocMYOBStartPeriod.Checked
@@ -338,7 +338,7 @@ Partial Public Class frmSettingsDB
             ds.SplitTimesheetBatches.Value = 50
         End If
 
-        ds.TimesheetStatus = CStr(cboStatus.SelectedItem)
+        ds.TimesheetStatus = CStr(cboTimesheetStatus.SelectedItem)
         ds.EmpJobCost = chkEnableServiceItems.Checked
         ds.EnableSuppliers = chkEnableSuppliers.Checked
         ds = Nothing

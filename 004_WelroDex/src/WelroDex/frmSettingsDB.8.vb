@@ -48,7 +48,7 @@ Partial Public Class frmSettingsDB
             Case modEnums.enmPayrollFormat.MYOB_CLOUD, modEnums.enmPayrollFormat.MYOB_WEB_AUTH_ONCE
                 ' Passes the inverse of the IP checkbox, and an address only when it is ticked.
                 ' The call to frmSettingsDBMap below passes both the same way.
-                modMYOBAPI.SetLoginDetails(sForm, mPayrollFormat, txtMyMYOBEmail.Text, txtMyMYOBPassword.Text, chkMYOBIP.Checked = False, chkXeroManual.Checked, chkPromptMyMyLogin.Checked, CInt(nudMYOBTimeout.Value), If(chkMYOBIP.Checked, txtMYOBIP.Text, ""))
+                modMYOBAPI.SetLoginDetails(sForm, mPayrollFormat, txtMyMYOBEmail.Text, txtMyMYOBPassword.Text, chkMYOBIP.Checked = False, chkXeroManual.Checked, chkPrompt.Checked, CInt(updMaxTimeoutMYOB.Value), If(chkMYOBIP.Checked, txtMYOBIP.Text, ""))
 
                 sUserName = txtUserID.Text
                 sPassWord = txtPassword.Text
@@ -134,7 +134,7 @@ Partial Public Class frmSettingsDB
                     ' If the main site is not found, its own values stay.
                     If _comodFiles.GarviDex.Sites(iIndex).SeparatePayrollForMainSite <> "" Then
                         'this is a fake site... need to get the main site!
-                        iNewIndex = _comodFiles.GarviDex.Sites.Find(_comodFiles.GarviDex.Sites(iIndex).SeparatePayrollForMainSite)
+                        iNewIndex = _comodFiles.GarviDex.Sites.IndexOf(_comodFiles.GarviDex.Sites(iIndex).SeparatePayrollForMainSite)
                         If iNewIndex <> -1 Then
                             sName = _comodFiles.GarviDex.Sites(iNewIndex).SiteName
                             sBatchName = _comodFiles.GarviDex.Sites(iNewIndex).PayGroupBatch
@@ -180,7 +180,7 @@ Partial Public Class frmSettingsDB
             sPassWord = frmLogin.retPassword
         End If
 
-        Dim frmDB As New frmSettingsDBMap(mRunningParallel, mPayrollFormat, mMappings, sBatch, sName, chkConnect.Checked, chkEnterprise.Checked, cboConnect.Text, cboDriver.Text, sUserName, sPassWord, sCompanyFile, chkXeroManual.Checked, txtMyMYOBEmail.Text, txtMyMYOBPassword.Text, chkMYOBIP.Checked = False, If(chkMYOBIP.Checked, txtMYOBIP.Text, ""))
+        Dim frmDB As New frmSettingsDBMap(mRunningParallel, mPayrollFormat, mMappings, sBatch, sName, chkPremier.Checked, chkEnterprise.Checked, cboConnect.Text, cboDriver.Text, sUserName, sPassWord, sCompanyFile, chkXeroManual.Checked, txtMyMYOBEmail.Text, txtMyMYOBPassword.Text, chkMYOBIP.Checked = False, If(chkMYOBIP.Checked, txtMYOBIP.Text, ""))
         ' The dialog is shown only if it was not disposed while being built.
         If Not frmDB.IsDisposed Then frmDB.ShowDialog(Me)
 
@@ -191,9 +191,9 @@ Partial Public Class frmSettingsDB
     End Sub
 
     Private Sub RefreshConnectionCombo(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        butPickSite.Enabled = chkConnect.Checked
+        butPickSite.Enabled = chkPremier.Checked
 
-        cboConnect.Enabled = chkConnect.Checked
+        cboConnect.Enabled = chkPremier.Checked
 
         ' The lookup entry is inserted once at the top, so repeated calls add no duplicate, and
         ' index 0 is that entry.
@@ -201,10 +201,10 @@ Partial Public Class frmSettingsDB
             cboConnect.Items.Insert(0, LookUpById(150000))
         End If
 
-        If Not chkConnect.Checked Then
+        If Not chkPremier.Checked Then
             Try
                 ' If the stored connection cannot be set, the combo falls back to the first entry.
-                cboConnect.Text = mMappings.MYOB.AllowChangeOfConnection
+                cboConnect.Text = mMappings.MYOB.PremierConnectType
             Catch
                 cboConnect.SelectedIndex = 0
             End Try

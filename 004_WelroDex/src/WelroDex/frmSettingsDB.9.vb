@@ -69,7 +69,7 @@ Partial Public Class frmSettingsDB
 
             ' The IP box is sent only when client action is checked. Otherwise an empty string is
             ' passed.
-            MYOB.SetLoginDetails(Me, mPayrollFormat, DirectCast(GetMyobEmailBox(Me), TextBox).Text, txtMyMYOBPassword.Text, Not chkClientAction.Checked, chkXeroManual.Checked, DirectCast(GetMaxTimeoutCheck(Me), uctGroupCheck).Checked, Convert.ToInt32(DirectCast(GetMaxTimeoutUpDown(Me), NumericUpDown).Value), If(chkClientAction.Checked, DirectCast(GetMyobIpBox(Me), TextBox).Text, ""))
+            MYOB.SetLoginDetails(Me, mPayrollFormat, DirectCast(GetMyobEmailBox(Me), TextBox).Text, txtMyMYOBPassword.Text, Not chkMYOBIP.Checked, chkXeroManual.Checked, DirectCast(GetMaxTimeoutCheck(Me), uctGroupCheck).Checked, Convert.ToInt32(DirectCast(GetMaxTimeoutUpDown(Me), NumericUpDown).Value), If(chkMYOBIP.Checked, DirectCast(GetMyobIpBox(Me), TextBox).Text, ""))
 
             Dim strError As String = ""
             ' If the file list cannot be fetched, the error is shown and the company dialog is
@@ -147,9 +147,9 @@ Partial Public Class frmSettingsDB
         ' The two dialog classes take the row text in different argument positions: first here,
         ' fourth below.
         If ControlHelpers.CaptureInProgress Then
-            frmCompany = New frmNewLookSettingsDBCompany(lvwFiles.SelectedItems(0).Text, mRunningParallel, mPayrollFormat, mMappings.MYOB, strFileName, strJobNumber, strCompanyURL, strAuthID, strAuthSecret, strPassword, mMYOBCompanyFiles, chkClientAction.Checked, CStr(lvwFiles.SelectedItems(0).Tag))
+            frmCompany = New frmNewLookSettingsDBCompany(lvwFiles.SelectedItems(0).Text, mRunningParallel, mPayrollFormat, mMappings.MYOB, strFileName, strJobNumber, strCompanyURL, strAuthID, strAuthSecret, strPassword, mMYOBCompanyFiles, chkMYOBIP.Checked, CStr(lvwFiles.SelectedItems(0).Tag))
         Else
-            frmCompany = New frmSettingsDBCompany(mRunningParallel, mPayrollFormat, mMappings.MYOB, lvwFiles.SelectedItems(0).Text, strFileName, strJobNumber, strCompanyURL, strAuthID, strAuthSecret, strPassword, mMYOBCompanyFiles, chkClientAction.Checked, CStr(lvwFiles.SelectedItems(0).Tag))
+            frmCompany = New frmSettingsDBCompany(mRunningParallel, mPayrollFormat, mMappings.MYOB, lvwFiles.SelectedItems(0).Text, strFileName, strJobNumber, strCompanyURL, strAuthID, strAuthSecret, strPassword, mMYOBCompanyFiles, chkMYOBIP.Checked, CStr(lvwFiles.SelectedItems(0).Tag))
         End If
         frmCompany.ShowDialog(Me)
 
@@ -202,7 +202,7 @@ Partial Public Class frmSettingsDB
         If _comodMain.UsingMYOBCloud(mRunningParallel) Then
             chkNoNegOne.Checked = True
             Call EnableCheckBox(chkNoNegOne, False)
-        ElseIf chkClientAction.Checked Then
+        ElseIf chkMYOBIP.Checked Then
         Else
             chkNoNegOne.Checked = False
         End If

@@ -23,7 +23,7 @@ Partial Public Class frmSettingsDBCompany
         ' the Try, so Sites must hold at least one entry.
         siteName = GarviDex.Sites.Item(0).SiteName
 
-        selectedSiteID = GarviDex.Sites.Find(curName)
+        selectedSiteID = GarviDex.Sites.IndexOf(curName)
 
         If selectedSiteID <> -1 Then
 

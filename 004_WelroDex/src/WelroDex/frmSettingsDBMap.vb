@@ -81,6 +81,32 @@ Public Class frmSettingsDBMap
         mMappings = Mappings
     End Sub
 
+    ''' <summary>
+    ''' Opens the full mapping, with the connection details chosen on the settings screen.
+    ''' </summary>
+    Public Sub New(ByVal RunningParallel As Boolean,
+                   ByVal PayrollFormat As modEnums.enmPayrollFormat,
+                   ByVal Mappings As clGlobalSettings,
+                   ByVal Batch As String,
+                   ByVal SiteName As String,
+                   ByVal UsePremier As Boolean,
+                   ByVal UseEnterprise As Boolean,
+                   ByVal PremierConnectType As String,
+                   ByVal Driver As String,
+                   ByVal UserID As String,
+                   ByVal Password As String,
+                   ByVal CompanyFile As String,
+                   ByVal XeroManualAuth As Boolean,
+                   ByVal MyMYOBUsername As String,
+                   ByVal MyMYOBPassword As String,
+                   ByVal UseMYOBCloud As Boolean,
+                   ByVal RemoteIPAddress As String)
+        InitializeComponent()
+        If ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then Exit Sub
+        Initialise(RunningParallel, PayrollFormat, Mappings, Batch, SiteName, UsePremier, UseEnterprise, PremierConnectType, Driver,
+                   UserID, Password, CompanyFile, XeroManualAuth, MyMYOBUsername, MyMYOBPassword, UseMYOBCloud, RemoteIPAddress)
+    End Sub
+
 #End Region
 
 #Region " Initialisation "
@@ -664,7 +690,7 @@ Public Class frmSettingsDBMap
 
     End Function
 
-    Private Sub cboPayGroup_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboPayGroup.SelectedIndexChanged
+    Private Sub cboPayGroup_SelectedIndexChanged(ByVal sender As Object, ByVal eventArgs As System.EventArgs) Handles cboPayGroup.SelectedIndexChanged
 
         Dim Entries As List(Of ColumnEntry)
         Dim Names As List(Of String)

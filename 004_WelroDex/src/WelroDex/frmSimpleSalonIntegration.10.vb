@@ -15,7 +15,7 @@ Partial Public Class frmSimpleSalonIntegration
         Dim helper As New Utils
         ' The JSON round trip gives deep copies, so changes to SalonTemp entries never reach the
         ' objects in sites.
-        Dim SalonTemp As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = JsonHelpers.JsonHelper.Deserialize(Of List(Of SimpleSalonAPI.SimpleSalonSiteInfo))(JsonHelpers.JsonHelper.Serialize(sites))
+        Dim SalonTemp As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = JsonHelpers.JsonHelper.FROMJS(Of List(Of SimpleSalonAPI.SimpleSalonSiteInfo))(JsonHelpers.JsonHelper.JS(sites))
 
         ' Unless the selected site is the master, only the selected site is loaded and processed.
         If msite Is Nothing OrElse msite.SiteCode <> maSiteCode Then
@@ -52,7 +52,7 @@ Partial Public Class frmSimpleSalonIntegration
             ' This snapshot of GarviDex is put back after each site's request, so one site's
             ' settings do not carry into the next.
             Dim Garvidex_Old = _comodMain.Clone(_comodFiles.GarviDex)
-            Dim resobj = (New SimpleSalonAPI(acsite, GarvidexSettings)).GetSSRosterTypes(False)
+            Dim resobj = (New SimpleSalonAPI(acsite, GarvidexSettings)).getSSRosterTypesList(False)
             ' Any result that is neither a roster-type list nor an SSError is ignored.
             If TypeOf resobj Is SimpleSalonAPI.RosterTypesList Then
                 If Not fpRosterTypes.ContainsKey(acSiteCode) Then fpRosterTypes.Add(acSiteCode, New List(Of SimpleSalonAPI.RosterTypesList))
@@ -91,7 +91,7 @@ Partial Public Class frmSimpleSalonIntegration
         'GET GARVIDEX CREDENTIALS
         Dim credentials As clGarviDexSettings = ExternalInterfaces.BridatoData.devReadGarvidex(s.SiteCode)
         Dim Garvidex_Old = _comodMain.Clone(_comodFiles.GarviDex)
-        Dim ResObj = (New SimpleSalonAPI(s, credentials)).GetSSRosterTypes(False)
+        Dim ResObj = (New SimpleSalonAPI(s, credentials)).getSSRosterTypesList(False)
         If TypeOf ResObj Is SimpleSalonAPI.SSError Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & CType(ResObj, SimpleSalonAPI.SSError).NiceMessage(), MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
@@ -141,7 +141,7 @@ Partial Public Class frmSimpleSalonIntegration
                         act.IsTSRole = False
                     End If
                     ' The color always comes from the service, even for saved mappings.
-                    act.SSColor = rt.color
+                    act.SSColor = rt.colour
                     sitet = Nothing
 
                     Dim mapping As New uct_SimpleSalonRosterTypeToRoleMapping(act, s2, s1)

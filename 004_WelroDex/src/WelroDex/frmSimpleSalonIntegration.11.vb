@@ -16,7 +16,7 @@ Namespace WelroDex
 
             ' The JSON round trip gives PPList its own copies of the site objects, separate from
             ' the entries in SiteList.
-            Dim PPList As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = JsonHelpers.JsonHelper.Deserialize(Of List(Of SimpleSalonAPI.SimpleSalonSiteInfo))(JsonHelpers.JsonHelper.Serialize(SiteList))
+            Dim PPList As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = JsonHelpers.JsonHelper.FROMJS(Of List(Of SimpleSalonAPI.SimpleSalonSiteInfo))(JsonHelpers.JsonHelper.JS(SiteList))
 
             Dim Roster As Object
             Dim RosterList As System.Collections.Generic.SortedList(Of String, List(Of SimpleSalonAPI.SSRosterList))

@@ -77,7 +77,7 @@ Partial Public Class frmSimpleSalonIntegration
         ' The range is inclusive, so 13 days gives a fortnight and 6 a week: a start on day 1 ends
         ' on day 14 or day 7.
         Dim newEndDate As Date = newStartDate.AddDays(If(thisCredential.FortnightlyRoster, 13, 6))
-        Dim newRoster = New Roster(newStartDate, newEndDate)
+        Dim newRoster = New ObsaTo.Core.Roster(newStartDate, newEndDate)
         BridaToSync.RosterSync2.ImportRosterForSite(userId, newRoster, -1, -1)
 
     End Sub
@@ -286,4 +286,18 @@ Partial Public Class frmSimpleSalonIntegration
 #End Region
 
 End Class
+End Namespace
+
+Namespace WelroDex
+    Friend Module FlexGridColumnExtensions
+        ''' <summary>
+        ''' The column's index, or -1 when the grid has no column by the name looked up (Cols(name)
+        ''' then gives Nothing), so a missing column reads like a failed search.
+        ''' </summary>
+        <System.Runtime.CompilerServices.Extension()>
+        Friend Function SafeIndex(ByVal col As C1.Win.C1FlexGrid.Column) As Integer
+            If col Is Nothing Then Return -1
+            Return col.Index
+        End Function
+    End Module
 End Namespace

@@ -226,7 +226,7 @@ Partial Public Class frmSimpleSalonIntegration
         'txtDomeUsername
         '
         Me.txtDomeUsername.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.txtDomeUsername.EditMask = Nothing
+        Me.txtDomeUsername.EditMaskActual = Nothing
         Me.txtDomeUsername.Font = New System.Drawing.Font(CStr(GetIndexedValue(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.txtDomeUsername.HintText = ""
         Me.txtDomeUsername.Location = New System.Drawing.Point(209, 146)
@@ -243,7 +243,7 @@ Partial Public Class frmSimpleSalonIntegration
         'txtDomeId
         '
         Me.txtDomeId.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.txtDomeId.EditMask = Nothing
+        Me.txtDomeId.EditMaskActual = Nothing
         Me.txtDomeId.Font = New System.Drawing.Font(CStr(GetIndexedValue(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.txtDomeId.HintText = ""
         Me.txtDomeId.Location = New System.Drawing.Point(356, 97)
@@ -565,7 +565,7 @@ Partial Public Class frmSimpleSalonIntegration
         'txtWlSearch
         '
         Me.txtWlSearch.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.txtWlSearch.EditMask = Nothing
+        Me.txtWlSearch.EditMaskActual = Nothing
         Me.txtWlSearch.Font = New System.Drawing.Font(StringTable.GetMessageText(35298), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.txtWlSearch.HintText = ""
         Me.txtWlSearch.Location = New System.Drawing.Point(251, 9)
@@ -630,7 +630,7 @@ Partial Public Class frmSimpleSalonIntegration
         'txtssSearch
         '
         Me.txtssSearch.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.txtssSearch.EditMask = Nothing
+        Me.txtssSearch.EditMaskActual = Nothing
         Me.txtssSearch.Font = New System.Drawing.Font(CStr(GetIndexedValue(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.txtssSearch.HintText = ""
         Me.txtssSearch.Location = New System.Drawing.Point(297, 9)
@@ -1271,7 +1271,7 @@ Partial Public Class frmSimpleSalonIntegration
         'txtDomePassword
         '
         Me.txtDomePassword.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.txtDomePassword.EditMask = Nothing
+        Me.txtDomePassword.EditMaskActual = Nothing
         Me.txtDomePassword.Font = New System.Drawing.Font(CStr(GetIndexedValue(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.txtDomePassword.HintText = ""
         Me.txtDomePassword.Location = New System.Drawing.Point(209, 189)

@@ -102,7 +102,7 @@ Partial Public Class frmSimpleSalonIntegration
         With Access
             For x As Integer = 0 To .Sites.Count - 1
                 Dim Uname = .Sites(x).Username
-                If .IsSiteAvailable(Uname) Then
+                If .SiteIsAvailable(Uname) Then
                     ' This guard keeps codes already added above from being added twice to
                     ' _siteNames.
                     If uu.Contains(Uname) = False Then
@@ -127,7 +127,7 @@ Partial Public Class frmSimpleSalonIntegration
             grdExtIntStaff.Rows.Count = 1
 
             Dim pw As New List(Of SimpleSalonAPI.SimpleSalonSiteInfo)
-            pw = RosterSync2.LoadSiteInfos(AccessibleSites, False, True)
+            pw = BridaToSync.RosterSync2.LoadSiteInfos(AccessibleSites, False, True)
             ' MissingSites ends up holding accessible codes with no stored site info. Each one
             ' gets a non-master placeholder below.
             Dim MissingSites As List(Of String) = _comodMain.Clone(Of List(Of String))(AccessibleSites)
@@ -135,7 +135,7 @@ Partial Public Class frmSimpleSalonIntegration
             For x As Integer = 0 To pw.Count - 1
 
                 If pw(x).CompanyIDs.Count = 0 Then
-                    pw(x).CompanyIDs = RosterSync2.GetLookupValues(pw(x).SiteCode)
+                    pw(x).CompanyIDs = BridaToSync.RosterSync2.GetLookupValues(pw(x).SiteCode)
                 End If
                 If pw(x).SiteName = "" Then
                     If _siteNames.ContainsKey(pw(x).SiteCode) Then
@@ -171,10 +171,10 @@ Partial Public Class frmSimpleSalonIntegration
     End Sub
 
     Sub LoadCombos(ByVal SiteNames As SortedList(Of String, String))
-        Dim psi As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = RosterSync2.LoadSiteInfos(AccessibleSites, False, True)
+        Dim psi As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = BridaToSync.RosterSync2.LoadSiteInfos(AccessibleSites, False, True)
         Dim HasMasterInfo As Boolean = False
         Dim sc As New List(Of NewCombo)({cboSiteMappingsiteList, cboListsSiteList, cboStaffMappingSiteList, cboRosterSiteList, cboRosterTypeSitesList})
-        Dim K = RosterSync2.FindMasterSite(psi)
+        Dim K = BridaToSync.RosterSync2.FindMasterSite(psi)
         ' When bx is True, the combos list only the current user's own site.
         Dim bx As Boolean = True
         Dim u As String = Username

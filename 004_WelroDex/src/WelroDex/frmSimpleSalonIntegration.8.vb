@@ -2,7 +2,7 @@ Imports ObsaTo
 Imports ObsaTo.BridaToTypes.BridaToDataTypes
 Imports ObsaTo.wlInterface
 Imports C1.Win.C1FlexGrid
-Imports SimpleSalonAPI
+Imports WelroDex.SimpleSalonAPI
 Imports WelroDex.ExternalInterfaces
 Imports WelroDex.ExtIntegrationMatching
 Imports BridaToSync
@@ -56,7 +56,7 @@ Partial Public Class frmSimpleSalonIntegration
         Dim lastSiteCode As String = ""
         Dim siteIndex As Integer = -1
         Dim siteCodes As New List(Of String)
-        Dim siteInfos As List(Of SimpleSalonSiteInfo) = RosterSync2.LoadSiteInfos(AccessibleSites, False, False)
+        Dim siteInfos As List(Of SimpleSalonSiteInfo) = BridaToSync.RosterSync2.LoadSiteInfos(AccessibleSites, False, False)
         Dim i As Integer
         Dim j As Integer
         Dim r As C1.Win.C1FlexGrid.Row
@@ -79,7 +79,7 @@ Partial Public Class frmSimpleSalonIntegration
             If siteCode IsNot Nothing OrElse siteCode <> "" Then
                 If lastSiteCode <> siteCode Then
                     'new site: start its operator mappings afresh
-                    siteIndex = RosterSync2.IndexOfSiteCode(siteInfos, siteCode.ToString)
+                    siteIndex = BridaToSync.RosterSync2.IndexOfSiteCode(siteInfos, siteCode.ToString)
                     siteInfos(siteIndex).OperatorMappings = New SimpleSalonOperatorMapping
                     siteInfos(siteIndex).OperatorMappings.Items = New List(Of SimpleSalonOperatorCodeMap)
                     siteInfos(siteIndex).OperatorMappings.Items.Clear()
@@ -97,7 +97,7 @@ Partial Public Class frmSimpleSalonIntegration
             End If
         Next
 
-        RosterSync2.RunSiteUpdateScript(siteInfos)
+        BridaToSync.RosterSync2.RunSiteUpdateScript(siteInfos)
 
         ' The cached BridaTo staff of each saved site is dropped so LoadStaffGrids reloads it from
         ' the updated data.
@@ -224,7 +224,7 @@ Partial Public Class frmSimpleSalonIntegration
     End Sub
 
     Private Sub OpenInterfaceRoster(sender As Object, e As EventArgs)
-        If Not WhichInterface = enExternalInterfaces.enSimpleSalon Then Exit Sub
+        If Not WhichInterface = enExternalInterfaces.SimpleSalon Then Exit Sub
 
         'show the salon software status and options
         ShowSimpleSalonRoster()

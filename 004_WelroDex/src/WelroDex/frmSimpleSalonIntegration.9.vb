@@ -1,6 +1,6 @@
 Imports ObsaTo
 Imports ObsaTo.Core
-Imports SimpleSalonAPI
+Imports WelroDex.SimpleSalonAPI
 
 
 Namespace WelroDex
@@ -64,7 +64,7 @@ Partial Public Class frmSimpleSalonIntegration
 
             siteInfo = New SimpleSalonSiteInfo(siteCode)
 
-            If Not siteInfo.ReadSiteInfo() Then
+            If Not siteInfo.doRead() Then
                 Continue For
             End If
 
@@ -72,19 +72,19 @@ Partial Public Class frmSimpleSalonIntegration
             staffList = ExternalInterfaces.BridatoData.ReadStaffForSite(staffSiteCode)
 
             ' Only a non-empty mapped code replaces the default owner and looks up the staff name.
-            If CStr(siteInfo.OperatorMappings.GetBridaToCode(resourceID, staffMemberID)) <> "" Then
-                ownerID = CStr(siteInfo.OperatorMappings.GetBridaToCode(resourceID, staffMemberID))
+            If CStr(siteInfo.OperatorMappings.BridaToCode(resourceID, staffMemberID)) <> "" Then
+                ownerID = CStr(siteInfo.OperatorMappings.BridaToCode(resourceID, staffMemberID))
                 staffMemberName = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(staffSiteCode, staffList, True, True, ownerID, False, False, False, False, "", False, False)
             End If
 
             For roster_row = 0 To rosterBySite(roserKeyStaff).Count - 1
 
-                Dim r = CType(rosterBySite(roserKeyStaff)(roster_row).roster, Roster)
+                Dim r = CType(rosterBySite(roserKeyStaff)(roster_row).roster, SimpleSalonAPI.Roster)
 
-                Dim rosDate = r.StartLocal.Date
-                Dim rosStart = r.StartLocal
-                Dim rosFinish = r.EndLocal
-                Dim rosType = r.RosterType.name
+                Dim rosDate = r.StrictLocal_time_start().Date
+                Dim rosStart = r.StrictLocal_time_start()
+                Dim rosFinish = r.StrictLocal_time_end()
+                Dim rosType = r.roster_type.name
 
                 ' Filter on company IDs, staff key and shift date, so every shift for one staff
                 ' member on one day lands in the same grid row.
@@ -203,7 +203,7 @@ Partial Public Class frmSimpleSalonIntegration
 
         ' The JSON round trip gives a separate list of site objects, so changes to it leave
         ' siteList alone.
-        Dim se = JsonHelpers.JsonHelper.FromJson(Of List(Of SimpleSalonSiteInfo))(JsonHelpers.JsonHelper.ToJson(siteList))
+        Dim se = JsonHelpers.JsonHelper.FROMJS(Of List(Of SimpleSalonSiteInfo))(JsonHelpers.JsonHelper.JS(siteList))
 
         ' Without a master site, or when the chosen site is not the master, only the chosen site
         ' is loaded.
@@ -212,7 +212,7 @@ Partial Public Class frmSimpleSalonIntegration
             se = BridaToSync.RosterSync2.LoadSiteInfos(New List(Of String) From {currented_site}, True, False)
         End If
 
-        Dim ssResources = New SortedList(Of String, List(Of Resources))
+        Dim ssResources = New SortedList(Of String, List(Of SimpleSalonAPI.Resources))
         Dim ssErrors = New SortedList(Of String, List(Of SSError))
 
         Dim siteInfo As SimpleSalonSiteInfo
@@ -253,11 +253,11 @@ Partial Public Class frmSimpleSalonIntegration
 
             ' Results are grouped per site code; a result that is neither Resources nor SSError is
             ' dropped.
-            If TypeOf sres Is Resources Then
+            If TypeOf sres Is SimpleSalonAPI.Resources Then
                 If Not ssResources.ContainsKey(siteID) Then
-                    ssResources.Add(siteID, New List(Of Resources))
+                    ssResources.Add(siteID, New List(Of SimpleSalonAPI.Resources))
                 End If
-                ssResources(siteID).Add(CType(sres, Resources))
+                ssResources(siteID).Add(CType(sres, SimpleSalonAPI.Resources))
             ElseIf TypeOf sres Is SSError Then
                 If Not ssErrors.ContainsKey(siteID) Then
                     ssErrors.Add(siteID, New List(Of SSError))

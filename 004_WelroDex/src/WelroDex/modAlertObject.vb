@@ -29,6 +29,27 @@ Public Module modAlertObject
 
 		Dim Site As String
 
+		''' <summary>
+		''' Works out the alerts for the signed-in site: the qualification expiry alerts when
+		''' GlobalAlerts, else the alerts of the roster starting on RosterStartDate.
+		''' </summary>
+		Public Sub New(ByVal GlobalAlerts As Boolean, ByVal RosterStartDate As Date, ByVal RosterType As enumRosterType, ByVal Roster As clRoster, ByVal Roster_APIv1 As SolriNia.Core.Roster, ByVal Roster_APIv2 As ObsaTo.Core.Roster)
+			Me.Roster = Roster
+			Me.RosterType = RosterType
+			Me.RosterStartDate = RosterStartDate
+			Site = Cloud.Session.modSession.Username
+			PayGroup = _comodFiles.Groups.GetPayGroupAt(RosterStartDate)
+			AlertDetails = New List(Of modAlert.clsAlertDetail)
+			StaffList = New SortedList(Of String, StaffListItem)
+			Staff_APIv2_Quals = New SortedList(Of String, APIDictionaryList(Of String, Qualification))
+			BuildLists()
+			If GlobalAlerts Then
+				Alert_Qualifications()
+			Else
+				Alert_Roster_v2()
+			End If
+		End Sub
+
 
 		Public Sub BuildLists()
 

@@ -9,6 +9,10 @@ Public Module modNewListView
     Public Class NewListViewArgs
         Inherits EventArgs
         Public ColumnIndex As Int32
+
+        Public Sub New(ByVal ColumnIndex As Int32)
+            Me.ColumnIndex = ColumnIndex
+        End Sub
     End Class
 End Module
 

@@ -295,7 +295,8 @@ Public Module modRosterPublishing
         OBJString = GetType(ObsaTo.Core).GetField("OBJSession", _
             BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Item)
 
-        Return New ObsaTo.Core(BASEString, OBJString, 1, Cloud.Session.modSession.DisableChangesToDataOnServer, "")
+        CloneWLOBJ = New ObsaTo.Core(BASEString, OBJString, 1, Cloud.Session.modSession.DisableChangesToDataOnServer, "")
+        CloneWLOBJ.SetRoutingServer(gbTestingMode, gsApiServer)
 
     End Function
 
@@ -313,11 +314,6 @@ Public Module modRosterPublishing
         End If
 
         BackUpAPI = If(BridaToAPIv2_0 IsNot Nothing, CloneWLOBJ(BridaToAPIv2_0), Nothing)
-        ' In testing mode the backup is routed to the testing server, so a restore leaves
-        ' BridaToAPIv2_0 pointing there.
-        If BackUpAPI IsNot Nothing AndAlso gbTestingMode Then
-            BackUpAPI.RouteToTestingServer()
-        End If
 
         Try
             If BridaToAPIv2_0 IsNot Nothing Then

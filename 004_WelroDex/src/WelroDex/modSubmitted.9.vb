@@ -72,6 +72,17 @@ Partial Module modSubmitted
             AftIndex = -1
         End Sub
 
+        ''' <summary>
+        ''' The standard day: the group-level allocation (as the six-value constructor), with the
+        ''' critical time of the standard day ad.
+        ''' </summary>
+        Sub New(ByVal ad As clGroups.clAllocDay, ByVal ground As Integer, ByVal colName As String, ByVal colAftMinsName As String, ByVal GivesSumCol As Boolean, _
+                    ByVal AftAsMins As Boolean, ByVal ColFilledWithSpaces As Boolean)
+            Me.New(ground, colName, colAftMinsName, GivesSumCol, AftAsMins, ColFilledWithSpaces)
+            CritTime = ad.CritTime
+            If ad.UseCritTime Then ColAftCritTime = ad.ColAftCritTime
+        End Sub
+
         Sub New(ByVal ad As clGroups.clAllocDay)
             UseCritTime = True
             IsEnabled = False

@@ -15,6 +15,16 @@ Public Class ucTopPanel2
     Private mMaximized As Boolean
     Private mThemeIcons As Boolean
 
+    ''' <summary>
+    ''' The title bar of RefForm; with ThemeIcons the picture boxes take the bar's colour and are
+    ''' kept square.
+    ''' </summary>
+    Public Sub New(ByVal RefForm As System.Windows.Forms.Form, ByVal ThemeIcons As Boolean)
+        InitializeComponent()
+        Me.RefForm = RefForm
+        mThemeIcons = ThemeIcons
+    End Sub
+
     Private Sub lblcaption_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If e.Button = Windows.Forms.MouseButtons.Left Then
             mDrag = True

@@ -480,6 +480,11 @@ Public Class uctSortedCombo
             Private mSortType As SortTypes
             Private mbReverse As Boolean
 
+            Public Sub New(ByVal SortType As SortTypes, ByVal Reverse As Boolean)
+                mSortType = SortType
+                mbReverse = Reverse
+            End Sub
+
             Public Function Compare(ByVal x As SortedItem, ByVal y As SortedItem) As Integer Implements IComparer(Of SortedItem).Compare
                 Dim loFirst As Object = x.SortValue
                 Dim loSecond As Object = y.SortValue

@@ -691,6 +691,13 @@ Namespace WelroDex
 
             End Sub
 
+            Public Sub New(ByVal Text As String, ByVal Width As Integer, ByVal TextAlign As System.Windows.Forms.HorizontalAlignment)
+
+                Me.New(Text, Width)
+                Me.TextAlign = TextAlign
+
+            End Sub
+
         End Class
 
 #End Region

@@ -105,6 +105,15 @@ Public Class uct_SimpleSalonRosterTypeToRoleMapping
 
 
     End Sub
+    ''' <summary>
+    ''' The mapping as chosen in the control, in the form the salon site settings keep.
+    ''' </summary>
+    Public ReadOnly Property SelectedMapping As SimpleSalonAPI.RoleMappingAction
+        Get
+            Return JsonHelpers.JsonHelper.FROMJS(Of SimpleSalonAPI.RoleMappingAction)(JsonHelpers.JsonHelper.JS(GetChangedroleMapping()))
+        End Get
+    End Property
+
     Function GetChangedroleMapping() As Object
         Dim newMap As clSimpleSalonRosterRoleMappings.RoleMap
         ' The JSON round-trip makes a separate copy, so edits here leave RoleMapping unchanged

@@ -304,7 +304,7 @@ Public Module modAPIAwardCollatedRowv2_0
             If GarviDex.CentralisedPayrollBureau AndAlso GarviDex.ThisLocationIsPayrollBureau Then
 
             Else
-                If GarviDex.DepartmentOption <> enmDepartmentOption.NONE Then
+                If GarviDex.DepartmentOption <> enmDeptOptions.NO_DEPARTMENTS Then
                     Dim i As Integer = modAPIStaffv2_0.IndexOf(stfUse, StaffCode, True)
                     If i <> -1 Then
                         Dim staffDepts = stfUse.Items(i).SiteInfo(SiteCode).Departments
@@ -335,7 +335,7 @@ Public Module modAPIAwardCollatedRowv2_0
             If GarviDex.CentralisedPayrollBureau AndAlso GarviDex.ThisLocationIsPayrollBureau Then
 
             Else
-                If GarviDex.DepartmentOption <> enmDepartmentOption.NONE Then
+                If GarviDex.DepartmentOption <> enmDeptOptions.NO_DEPARTMENTS Then
                     Dim i As Integer = modAPIStaffv2_0.IndexOf(stfUse, StaffCode, True)
                     If i <> -1 Then
                         Dim staffDepts = stfUse(i).SiteInfo(SiteCode).Departments
@@ -368,7 +368,7 @@ Public Module modAPIAwardCollatedRowv2_0
             'Get Department Options of staff
             Dim staffDepts As APIUnorderedUniqueList(Of String)
             If Not IsPayroll Then
-                If GarviDex.DepartmentOption <> enmDepartmentOption.NONE Then
+                If GarviDex.DepartmentOption <> enmDeptOptions.NO_DEPARTMENTS Then
                     staffDepts = StaffItem.SiteInfo(SiteCode).Departments
                     If staffDepts.Count = 0 Then
                         staffDepts.Add(GetDefaultDepartment(StaffItem, SiteCode, GarviDex))
@@ -1266,7 +1266,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                 ' Hours-type allowances are re-valued to each part's length in
                                 ' minutes. Other types start at 0 on the new part and keep their
                                 ' full value on the original.
-                                If OptAllowAugment.Ptype = OptAllowance.enmPaymentType.Hours Then
+                                If OptAllowAugment.Ptype = AllowancePromptType.Duration Then
                                     newOpt.Val = (OTSplit.EndTime - OTSplit.StartTime).TotalMinutes
                                     SplitWithinOTHours.Opt(i).Val = (SplitWithinOTHours.EndTime - SplitWithinOTHours.StartTime).TotalMinutes
                                 End If
@@ -1296,7 +1296,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                 Dim newOpt As New OptAllowance.Input
                                 newOpt.OptId = SplitWithinOTHours.Opt(i).OptId
                                 newOpt.Val = 0
-                                If OptAllowAugment.Ptype = OptAllowance.enmPaymentType.Hours Then
+                                If OptAllowAugment.Ptype = AllowancePromptType.Duration Then
                                     newOpt.Val = (NonOTSplit.EndTime - NonOTSplit.StartTime).TotalMinutes
                                     SplitWithinOTHours.Opt(i).Val = (SplitWithinOTHours.EndTime - SplitWithinOTHours.StartTime).TotalMinutes
                                 End If

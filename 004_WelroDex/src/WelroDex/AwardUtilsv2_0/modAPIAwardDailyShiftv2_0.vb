@@ -507,7 +507,7 @@ Namespace WelroDex.AwardUtilsv2_0
                         Dim BusinessHrsEndTime As New Core.Time(BusinessHours.EndTime.Hour, BusinessHours.EndTime.Minute)
 
                         ' Days join across midnight in both directions only in this branch.
-                        If BusinessHoursSpanAtLeast24Hours(BusinessHrsStartTime, BusinessHrsEndTime) AndAlso PayGroup.Shifts24Hr Then
+                        If GarviDexSettingsUtilsv2_0.modAPIGarviDexSettingsv2_0.BusinessHoursSpanAtLeast24Hours(BusinessHrsStartTime, BusinessHrsEndTime) AndAlso PayGroup.Shifts24Hr Then
                             If ctr = 0 Then
                                 Dim LastDaySplitLst As Core.APIIDList(Of Core.Timesheet.Split) = If(LastDayOfPreviousTimesheet Is Nothing, Nothing, LastDayOfPreviousTimesheet)
 

@@ -410,7 +410,7 @@ Namespace WelroDex.AwardUtilsv2_0
                                     ' overtime has its OT split taken out of the shift. The split
                                     ' is kept in sldOverridesNormal(u) instead.
                                     If _timesheet.PayGroups.Roles(roleIdx).ApplicGroups.Contains(grp.Name) AndAlso
-                                    _timesheet.PayGroups.Roles(roleIdx).InOT = RoleOTOption.NONE Then
+                                    _timesheet.PayGroups.Roles(roleIdx).InOT = RoleOTOption.REMOVE Then
                                         ' must be being used in other pay groups to overwrite the daily
                                         ' rules for the overtime pay ... so let's record that and overwrite
                                         ' the daily rule for OT too
@@ -649,7 +649,7 @@ Namespace WelroDex.AwardUtilsv2_0
                         ' the named split as it stands. It also applies only when the role is not
                         ' marked to use the standard OT rules.
                         If sRoleIdx <> -1 AndAlso bOnlyDoOverriddenSplit = False Then
-                            If sRolesInOT(sRoleIdx).RoleOpt <> RoleOption.USE_STANDARD_OT_RULES Then
+                            If sRolesInOT(sRoleIdx).RoleOpt <> RoleOption.PROCESS_NORMALLY Then
                                 ' Non-OT splits of such roles are skipped here.
                                 If .IsOT = True Then
                                     Dim idx As Integer = IndexOfRoleInList(sRolesInOT, .Role)
@@ -700,7 +700,7 @@ Namespace WelroDex.AwardUtilsv2_0
 
                                 ' Roles on the standard OT rules get the rule set remapped through
                                 ' ApplyAltMappings. Other roles get the rule set unchanged.
-                                If sRoleIdx <> -1 AndAlso sRolesInOT(sRoleIdx).RoleOpt = RoleOption.USE_STANDARD_OT_RULES Then
+                                If sRoleIdx <> -1 AndAlso sRolesInOT(sRoleIdx).RoleOpt = RoleOption.PROCESS_NORMALLY Then
                                     ProcessDayRules(wsArgs,
                                                     v2, bKeepWrap, sds, sRolesInOT, bOnlyDoOverriddenSplit, crWk, u,
                                                     .Role, ApplyAltMappings(oRPH, sRolesInOT(sRoleIdx)),
@@ -720,7 +720,7 @@ Namespace WelroDex.AwardUtilsv2_0
                                                     roleName, isForAdditionalCostSplit)
                                 End If
                             Else
-                                If sRoleIdx <> -1 AndAlso sRolesInOT(sRoleIdx).RoleOpt = RoleOption.USE_STANDARD_OT_RULES Then
+                                If sRoleIdx <> -1 AndAlso sRolesInOT(sRoleIdx).RoleOpt = RoleOption.PROCESS_NORMALLY Then
                                     ProcessDayRules(wsArgs,
                                                     v2, bKeepWrap, sds, sRolesInOT, bOnlyDoOverriddenSplit, crWk, u,
                                                     .Role, ApplyAltMappings([oR], sRolesInOT(sRoleIdx)),

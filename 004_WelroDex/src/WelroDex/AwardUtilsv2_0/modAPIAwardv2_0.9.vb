@@ -76,7 +76,7 @@ Namespace WelroDex.AwardUtilsv2_0
                 Dim StartT As Time = New Time(GetGarviDexSettings().BusinessHours.Span.StartTime.Hour, GetGarviDexSettings().BusinessHours.Span.StartTime.Minute)
                 Dim EndT As Time = New Time(GetGarviDexSettings().BusinessHours.Span.EndTime.Hour, GetGarviDexSettings().BusinessHours.Span.EndTime.Minute)
 
-                If BusinessHoursSpanAtLeast24Hours(StartT, EndT) Then
+                If GarviDexSettingsUtilsv2_0.modAPIGarviDexSettingsv2_0.BusinessHoursSpanAtLeast24Hours(StartT, EndT) Then
 
                     ' When business hours span a full day or more, minutes are counted only if the
                     ' pay group uses 24-hour shifts.

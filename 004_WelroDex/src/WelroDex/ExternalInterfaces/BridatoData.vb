@@ -27,10 +27,8 @@ Namespace WelroDex.ExternalInterfaces
             ObjLoch = New ObsaTo.Core(m_APIKey, m_APISecret, 1, False, "")
 
             ' Routing is switched before any request is made, so the settings call goes to the
-            ' testing server.
-            If gbTestingMode Then
-                ObjLoch.RouteToTestingServer()
-            End If
+            ' testing server or the configured one.
+            ObjLoch.SetRoutingServer(gbTestingMode, gsApiServer)
 
             m_ErrDetails = ""
 

@@ -122,9 +122,9 @@ Namespace WelroDex.UserSettingsUtilsv2_0
                     out.MYOB.Driver = .Driver
                     With .Auth
                         out.MYOB.UserID = .Username
-                        out.MYOB.Password = CStr(GetUserPassword(UserSettings))
+                        out.MYOB.Password = CStr(GetPassword(UserSettings))
                         out.MYOB.MyMYOBEmail = .Username2
-                        out.MYOB.MyMYOBPassword = CStr(GetUserPasswordSecondary(UserSettings))
+                        out.MYOB.MyMYOBPassword = CStr(GetPassword2(UserSettings))
                         out.MYOB.PromptCred = .PromptAtConnect
                         out.MYOB.RemoteIPAddress = .RemoteIPAddress
                         out.MYOB.UseManualXeroAuth = .Manual

@@ -16,6 +16,10 @@ Namespace WelroDex.Cloud.Session
         Public Enum enumStatus As Integer
             OK = 0
             ALL = 512
+            ' The same GetRosterFileDates calls pass CType(0, enumStatus) in their twins
+            ' (frmJobsByRoleOld, frmMultiSiteTimeSheets.5): suppress nothing.
+            None = OK
+            Submitted = OK
         End Enum
 
         Public Username As String
@@ -29,10 +33,12 @@ Namespace WelroDex.Cloud.Session
         Private _OrigUserDesc As String
         Private _Host As String
 
-        Private _DataKey As Byte()
-        Private _DataIV As Byte()
-        Private _TrackerKey As Byte()
-        Private _TrackerIV As Byte()
+        ' The key material is in no file of the program; like the zeroed salt of Core's password
+        ' encryption, these stand as zeroed placeholders of Rijndael's sizes (256-bit key, 128-bit IV).
+        Private _DataKey As Byte() = New Byte(31) {}
+        Private _DataIV As Byte() = New Byte(15) {}
+        Private _TrackerKey As Byte() = New Byte(31) {}
+        Private _TrackerIV As Byte() = New Byte(15) {}
 
         Public ReadOnly Property OrigHost As String
             Get

@@ -286,6 +286,16 @@ Partial Public Class clSimpleSalonStaffMappings
         LinkIds = New List(Of String)
     End Sub
     ''' <summary>
+    ''' Adds the mapping unless one already links the same staff code at the same site to the same
+    ''' operator.
+    ''' </summary>
+    Public Sub AddIfNew(ByVal Mapping As clStaffMapping)
+        For Each m As clStaffMapping In Items
+            If m.Sitecode = Mapping.Sitecode AndAlso m.StaffCode = Mapping.StaffCode AndAlso m.DomeOperatorID = Mapping.DomeOperatorID Then Return
+        Next
+        Items.Add(Mapping)
+    End Sub
+    ''' <summary>
     ''' LinkIds records the IDs as loaded. DoUpdate uses it to find links that have since been
     ''' removed from Items.
     ''' </summary>

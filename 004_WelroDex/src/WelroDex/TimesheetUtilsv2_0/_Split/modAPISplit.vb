@@ -6,6 +6,7 @@ Public Module modAPISplit
     ''' Each span is rounded to whole minutes before summing, using banker's rounding: 7.5 gives 8,
     ''' 8.5 gives 8. outMinsNoSpan returns only the no-span part.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetColMinutes(ByVal Split As Core.Timesheet.Split, ByVal ColIndex As Integer, Optional ByRef outMinsNoSpan As Single = 0) As Single
         For i = 0 To Split.TSColumns(ColIndex).Spans.Count - 1
             Dim dur = Split.TSColumns(ColIndex).Spans(i).EndTime - Split.TSColumns(ColIndex).Spans(i).StartTime
