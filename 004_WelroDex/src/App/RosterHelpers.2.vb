@@ -39,7 +39,7 @@ Partial Module RosterHelpers
             ' A previous site name equal to the credentials username means returning to the main
             ' site, so it reconnects under the original session username.
             If CompareStrings(PrevSiteName, _comodFiles.AppCredentials.Username, False) = 0 Then
-                StartupHelpers.StartupTasks.ConnectToSite(Parent, DirectCast(ConcatStrings(strServer, LookupText(210402)), String), DirectCast(ReadPath(_comodFiles.Paths, strServer & DirectCast(LookupText(210402), String), strUsername), String), strUsername, strInstallCode, Cloud.Session.modSession.OrigUsername, False)
+                StartupHelpers.StartupTasks.ConnectToSite(Parent, DirectCast(ConcatStrings(strServer, LookupText(210402)), String), DirectCast(ReadPath(_comodFiles.Paths, strServer & DirectCast(LookupText(210402), String), strUsername), String), strUsername, strInstallCode, WelroDex.Cloud.Session.modSession.OrigUsername, False)
                 CurrentUsername = strUsername
                 DefaultSiteName = _comodFiles.Access.MainSiteName
             ElseIf Site.Username = _comodFiles.AppCredentials.Username Then
@@ -91,12 +91,12 @@ Partial Module RosterHelpers
             payg = Nothing
             ' Pay groups are required: a failed read aborts. A failed customised award read only
             ' falls back to an empty set.
-            If Not PayGroupUtilsv2_0.modAPIPayGroupv2_0.Read(Parent, Cloud.Session.modSession.Username, payg, False, False) Then
+            If Not PayGroupUtilsv2_0.modAPIPayGroupv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, payg, False, False) Then
                 Return False
             End If
             _comodFiles.Groups = DirectCast(ConvertPayGroupsToOldFormat(payg), clGroups)
             sca = Nothing
-            If CustomisedAwardsUtilsv2_0.modAPICustomisedAwardsv2_0.Read(Parent, Cloud.Session.modSession.Username, sca, False, False) Then
+            If CustomisedAwardsUtilsv2_0.modAPICustomisedAwardsv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, sca, False, False) Then
                 _comodFiles.CustomisedAwardBatches.Items("") = sca
             Else
                 _comodFiles.CustomisedAwardBatches.Items("") = New CustomisedAwards()
@@ -122,10 +122,10 @@ Partial Module RosterHelpers
         _comodFiles.Depts = New clDepartments()
 
         tUS = Nothing
-        UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Read(Parent, Cloud.Session.modSession.Username, Nothing, tUS, False, False)
+        UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, Nothing, tUS, False, False)
 
         LocList2 = New List(Of LocationOptions)()
-        LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.List(Parent, Cloud.Session.modSession.Username, New List(Of String)(), LocList2, True, False)
+        LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.List(Parent, WelroDex.Cloud.Session.modSession.Username, New List(Of String)(), LocList2, True, False)
 
         _comodMain.gLocations = New List(Of _comodMain.LocationDetail)()
         ' Builds gLocations from the clock location abbreviations that match a location name. The
@@ -166,16 +166,16 @@ Partial Module RosterHelpers
             End If
 
             locHolidays = Nothing
-            LocHolsUtilsv2_0.modAPILocHolsv2_0.Read(Parent, Cloud.Session.modSession.Username, Nothing, locHolidays, False, False)
+            LocHolsUtilsv2_0.modAPILocHolsv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, Nothing, locHolidays, False, False)
             _comodFiles.LocHols = DirectCast(ConvertPubHolsForPrinting(locHolidays), clPubHols)
 
             avail = Nothing
-            AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.Read(Parent, Cloud.Session.modSession.Username, Nothing, avail, False, False)
+            AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, Nothing, avail, False, False)
             _comodFiles.Avail = AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.ConvertToclAvailabilityForPrinting(avail)
         End If
 
         locMappings = Nothing
-        MappingUtilsv2_0.modAPIMappingsv2_0.Read(Parent, Cloud.Session.modSession.Username, Nothing, locMappings, False, False)
+        MappingUtilsv2_0.modAPIMappingsv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, Nothing, locMappings, False, False)
         _comodFiles.GlobalSettings = DirectCast(ConvertGlobalSettingsForPrinting(tUS, locMappings, _comodMain.UsingXero(False)), clGlobalSettings)
 
         ' Must follow the GlobalSettings conversion above, because the parallel payroll values are
@@ -183,7 +183,7 @@ Partial Module RosterHelpers
         If _comodFiles.GarviDex.RunningParallelPayrolls Then
             'Reconstitute payroll related settings
             par = New ObsaTo.Core.Parallel()
-            If ParallelUtilsv2_0.modAPIParallelsv2_0.Read(Parent, Cloud.Session.modSession.Username, New ObsaTo.Core.Parallel(), par, True, False) Then
+            If ParallelUtilsv2_0.modAPIParallelsv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, New ObsaTo.Core.Parallel(), par, True, False) Then
                 ParallelUtilsv2_0.modAPIParallelsv2_0.PopulateclGlobalSettings(_comodFiles.GlobalSettings, par)
             End If
         End If
@@ -193,14 +193,14 @@ Partial Module RosterHelpers
         ApplyPastelColours()
 
         x = Nothing
-        PayDetailsUtilsv2_0.modAPIPayDetailsv2_0.Read(Parent, Cloud.Session.modSession.Username, Nothing, x, False, False)
+        PayDetailsUtilsv2_0.modAPIPayDetailsv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, Nothing, x, False, False)
         ' Pay levels, auto-adjust qualifications and the qualification list below all come from
         ' the same PayDetails read.
         _comodFiles.PayLevels = DirectCast(ConvertPayLevelsForPrinting(x), clPayLevels)
         _comodFiles.PayLevelAutoAdjust = DirectCast(ConvertQualificationsForPrinting(x), clQualifications)
 
         y = Nothing
-        PubHolsUtilsv2_0.modAPIPubHolsv2_0.Read(Parent, Cloud.Session.modSession.Username, "", Nothing, y, False, False)
+        PubHolsUtilsv2_0.modAPIPubHolsv2_0.Read(Parent, WelroDex.Cloud.Session.modSession.Username, "", Nothing, y, False, False)
         _comodFiles.PubHols = DirectCast(ConvertPubHolsForPrinting(y), clPubHols)
         _comodFiles.Qualification = DirectCast(ConvertQualificationForPrinting(x), clQualification)
 
@@ -216,7 +216,7 @@ Partial Module RosterHelpers
                 oldUS = New UserSettings()
                 newUS = New UserSettings()
                 newUS.SiteSettingsInitialised = True
-                UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Write(Nothing, Cloud.Session.modSession.Username, oldUS, newUS, True)
+                UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Write(Nothing, WelroDex.Cloud.Session.modSession.Username, oldUS, newUS, True)
             End If
 
             ' Staff are read before the setup check, so an incomplete setup still loads staff and

@@ -10,7 +10,7 @@ Partial Module RosterHelpers
     ''' so the diff also carries the template's leave shifts.
     ''' </summary>
     Public Sub PublishRosterChanges(ByVal NewRoster As Roster, ByVal OldRoster As Roster, ByVal ChangeTypes As List(Of String))
-        Dim SiteInfo As WelroDex.cls_WlCustomerSitesList = modSportal.GetSportalSiteRec(Cloud.Session.modSession.Username)
+        Dim SiteInfo As WelroDex.cls_WlCustomerSitesList = modSportal.GetSportalSiteRec(WelroDex.Cloud.Session.modSession.Username)
         'check that this site actually has publishing turned on because it bloody well doesn't some times
         If SiteInfo IsNot Nothing AndAlso YNToBool(SiteInfo.EnablePubchange) Then
 
@@ -33,13 +33,13 @@ Partial Module RosterHelpers
                 Dim moddedTplRoster As Roster = Nothing
                 ' NewRoster is replaced only when Read returns True. When no template is read, the
                 ' roster passed in is published as it was.
-                If RosterUtilsv2_0._Template.modAPITemplate.Read(Nothing, Cloud.Session.modSession.Username, tplStartDate, tplEndDate, "Template" & If(fortnightlyRoster, "Fort", "Week") & tplStartIndex, _comodFiles.StaffAPI, Nothing, moddedTplRoster, True) Then
+                If RosterUtilsv2_0._Template.modAPITemplate.Read(Nothing, WelroDex.Cloud.Session.modSession.Username, tplStartDate, tplEndDate, "Template" & If(fortnightlyRoster, "Fort", "Week") & tplStartIndex, _comodFiles.StaffAPI, Nothing, moddedTplRoster, True) Then
                     NewRoster = moddedTplRoster
                 End If
             End If
 
             ' Department handling is on only when departments are in use and at least one exists.
-            Dim helper As New clRosterPublishHelper(Cloud.Session.modSession.Username, _comodFiles.StaffAPI, _comodFiles.Depts.Use AndAlso _comodFiles.Depts.Items.Count > 0,
+            Dim helper As New clRosterPublishHelper(WelroDex.Cloud.Session.modSession.Username, _comodFiles.StaffAPI, _comodFiles.Depts.Use AndAlso _comodFiles.Depts.Items.Count > 0,
                                                     NewRoster, OldRoster, YNToBool(SiteInfo.TreatFirstPubasPubchange), ChangeTypes, False) 'first time pub will usually be for a whole year
 
             ' When there are no changed shifts, nothing is sent to the portal.
@@ -209,11 +209,11 @@ Partial Module RosterHelpers
     End Function
 
     Friend Function GetOriginalLocation() As Object
-        Return Cloud.Session.modSession.OrigLocation
+        Return WelroDex.Cloud.Session.modSession.OrigLocation
     End Function
 
     Friend Function GetOriginalUsername() As Object
-        Return Cloud.Session.modSession.OrigUsername
+        Return WelroDex.Cloud.Session.modSession.OrigUsername
     End Function
 
     Friend Function IsFormOpen(ByVal form As Object) As Boolean
@@ -326,7 +326,7 @@ Partial Module RosterHelpers
     End Function
 
     Friend Function GetHost() As Object
-        Return Cloud.Session.modSession.Host
+        Return WelroDex.Cloud.Session.modSession.Host
     End Function
 
     Friend Function GetApplicationSetting() As Object

@@ -79,7 +79,7 @@ Module RosterSync2
     Public Function IsUserAuthorised(GarviDex As clGarviDexSettings) As Boolean
         ' True only when the session username exactly matches one of the names in the
         ' tilde-separated list. The match is case-sensitive.
-        Return "XMP3016~BLA1001~TIG0000~BREL~URB0002~TIG2705~BRA1010~SHA1011~HED2005~VER1020~VER1010".Split("~"c).ToList.Contains(Cloud.Session.modSession.Username)
+        Return "XMP3016~BLA1001~TIG0000~BREL~URB0002~TIG2705~BRA1010~SHA1011~HED2005~VER1020~VER1010".Split("~"c).ToList.Contains(WelroDex.Cloud.Session.modSession.Username)
     End Function
 
     Public Sub RemoveNullsAndSort(ByRef Sites As List(Of SimpleSalonAPI.SimpleSalonSiteInfo))

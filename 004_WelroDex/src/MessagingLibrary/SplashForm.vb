@@ -72,9 +72,9 @@ Friend Class SplashForm
         Licensing.LocationOptionsFile.Read(Me, locationOptions)
         LocOpts = LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(locationOptions, gCurrentLoginSettings)
 
-        BridaToAPIv2_0 = New ObsaTo.Core(AppCredentials.APIKey, AppCredentials.APISecret, 0, Cloud.Session.modSession.DisableChangesToDataOnServer, "")
+        BridaToAPIv2_0 = New ObsaTo.Core(AppCredentials.APIKey, AppCredentials.APISecret, 0, WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer, "")
         BridaToAPIv2_0.SetRoutingServer(gbTestingMode, gsApiServer)
-        Cloud.Session.modSession.ForceLoginDetails("", AppCredentials.Username, "", True)
+        WelroDex.Cloud.Session.modSession.ForceLoginDetails("", AppCredentials.Username, "", True)
 
         ' Skip the upgrade check when the marker file is present or when debugging.
         Dim skipUpgrade As Boolean = False
@@ -106,10 +106,10 @@ Friend Class SplashForm
         If My.Application.CommandLineArgs.Count = 5 Then
             ' A launch with arguments starts with server changes disabled. Two Yes answers are
             ' needed to enable them, and DefaultButton2 makes No the default.
-            Cloud.Session.modSession.DisableChangesToDataOnServer = True
+            WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer = True
             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Changes to data on the server are disabled. Do you want to enable them?", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Yes Then
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Are you sure you want to allow changes to data on the server?", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Yes Then
-                    Cloud.Session.modSession.DisableChangesToDataOnServer = False
+                    WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer = False
                 End If
             End If
         End If
@@ -123,7 +123,7 @@ Friend Class SplashForm
 
         ' The testing server is offered only for a launch with no arguments and a user name
         ' starting with "test".
-        If My.Application.CommandLineArgs.Count = 0 AndAlso testingFileExists AndAlso Cloud.Session.modSession.Username <> "" AndAlso Cloud.Session.modSession.Username.StartsWith("test") Then
+        If My.Application.CommandLineArgs.Count = 0 AndAlso testingFileExists AndAlso WelroDex.Cloud.Session.modSession.Username <> "" AndAlso WelroDex.Cloud.Session.modSession.Username.StartsWith("test") Then
             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Do you want to connect to the testing server?", MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
                 gbTestingMode = True
                 BridaToAPIv2_0.RouteToTestingServer()
@@ -177,7 +177,7 @@ Friend Class SplashForm
         ' five-argument launch. The fetch replaces the values read from the file.
         If Not Licensing.LocationOptionsFile.LocationFileExists() Then
             If My.Application.CommandLineArgs.Count <> 5 Then
-                LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.Read(Me, Cloud.Session.modSession.Username, App.RosterHelpers.ItemCount, gOrigLocationOptions, locationOptions, False, False)
+                LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.Read(Me, WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.ItemCount, gOrigLocationOptions, locationOptions, False, False)
                 LocOpts = LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(locationOptions, gCurrentLoginSettings)
             End If
         End If
@@ -191,7 +191,7 @@ Friend Class SplashForm
             Exit Sub
         End If
 
-        If Access.LoggedInAsSystemEngineer() Then
+        If _comodFiles.Access.LoggedInAsSystemEngineer() Then
             BridaToAPIv2_0.ShowDebugWindow()
         End If
 

@@ -161,7 +161,7 @@ Friend Class PayrollExportForm
         End If
 
         employeePayDetails = New PayDetails
-        PayDetailsUtilsv2_0.modAPIPayDetailsv2_0.Read(Me, Cloud.Session.modSession.Username, Nothing, employeePayDetails, True, False)
+        PayDetailsUtilsv2_0.modAPIPayDetailsv2_0.Read(Me, WelroDex.Cloud.Session.modSession.Username, Nothing, employeePayDetails, True, False)
 
         ' This batch key must exist in CustomisedAwardBatches.Items; the timesheet's own award may
         ' still be chosen over it.
@@ -171,7 +171,7 @@ Friend Class PayrollExportForm
         ' The weekly argument is Not FortnightlyTimesheet. Every site-level value here comes from
         ' Sites(0).
         submittedItem = New clSubmittedItem(_comodFiles.GarviDex.Sites(0).Server, _comodFiles.GarviDex.Sites(0).Password, companyFile, myobAdvanced, _comodMain.Clone(Of clSubmitted)(submittedTimesheet),
-            currentTimesheet, Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(0).FullSiteName, periodEnding, Not _comodFiles.GarviDex.FortnightlyTimesheet,
+            currentTimesheet, WelroDex.Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(0).FullSiteName, periodEnding, Not _comodFiles.GarviDex.FortnightlyTimesheet,
             payGroupBatch, jobNumber, _comodFiles.GarviDex.Sites(0).TABSLocationID, _comodFiles.GarviDex.Sites(0).SeparatePayrollForMainSite, award)
 
         printData = New clPrintData
@@ -210,7 +210,7 @@ Friend Class PayrollExportForm
         ' The site name is the first site's full name. With no sites it is DefaultSiteName for
         ' MICROSOFT_NAV, otherwise "". exportResult is read after this call as the outcome.
         exporter.PerformExport(Me, newVersionAvailable, payrollSettings, myobConfig,
-                               If(payrollSettings.PayrollFormat = enmPayrollFormat.PRECEDA OrElse payrollSettings.PayrollFormat = enmPayrollFormat.MICROSOFT_NAV, _comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username), ""),
+                               If(payrollSettings.PayrollFormat = enmPayrollFormat.PRECEDA OrElse payrollSettings.PayrollFormat = enmPayrollFormat.MICROSOFT_NAV, _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username), ""),
                                employeePayDetails, _comodFiles.StaffAPI, submittedItem, exportResult, payrollUserId, payrollPassword,
                                _comodMain.GetMYOBJobSplitType(payrollSettings.PayrollFormat, myobConfig),
                                App.RosterHelpers.HeaderTitle, App.RosterHelpers.HeaderSubtitle, myobForExport.DoNotUpdateHourlyRates, periodEnding,
@@ -345,13 +345,13 @@ Friend Class PayrollExportForm
                 ' Fills a whole-site summary plus one section per department. Only
                 ' summaryPrintData is written to file and attached here.
                 AddTimesheetSummarySections(submittedItem.FullSiteName, False, submittedItem.Sheet.Staff, submittedItem.Sheet, submittedItem.StartDate, summaryPrintData, isWeekly,
-                                            _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), _comodFiles.GlobalSettings.DollarsOnTSSummary, printDeductions, printDeductions, printOnCosts, departmentPrintData, Cloud.Session.modSession.Username)
+                                            _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), _comodFiles.GlobalSettings.DollarsOnTSSummary, printDeductions, printDeductions, printOnCosts, departmentPrintData, WelroDex.Cloud.Session.modSession.Username)
 
                 exportName = StringTable.StringTable.GetMessageText(369884) & App.RosterHelpers.DefaultSiteName & StringTable.StringTable.GetMessageText(4832) & submittedItem.StartDate.ToString(StringTable.StringTable.GetMessageText(131546))
                 ' The attachment loop below rebuilds this file's path from the same folder,
                 ' exportName and extension text. Change both together or the file will not be
                 ' found and will be silently left out.
-                summaryPrintData.ExportToFile(Me, "", exportName & StringTable.StringTable.GetMessageText(26342), _comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username), True, True)
+                summaryPrintData.ExportToFile(Me, "", exportName & StringTable.StringTable.GetMessageText(26342), _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username), True, True)
                 attachmentNames.Add(exportName)
 
                 ' Splitting on ';' always yields at least one element, so index 0 exists even for
@@ -368,14 +368,14 @@ Friend Class PayrollExportForm
                 ' notice.
                 If payrollSettings.PayrollFormat = enmPayrollFormat.MICROSOFT_NAV Then
                     fileName = StringTable.StringTable.GetMessageText(170306) & App.RosterHelpers.DefaultSiteName & StringTable.StringTable.GetMessageText(5448) & submittedItem.StartDate.ToString(StringTable.StringTable.GetMessageText(148510)) & StringTable.StringTable.GetMessageText(26342)
-                    timesheetFile = _comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & fileName
+                    timesheetFile = _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & fileName
                     If System.IO.File.Exists(timesheetFile) Then
                         fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(timesheetFile), 0, 0, False, True)
                         email.Attachments.Add(New EmailMessage.Attachment(fileName, fileStream))
                         fileStream.Close()
                     End If
                 Else
-                    timesheetFile = _comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(163274)
+                    timesheetFile = _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(163274)
                     If System.IO.File.Exists(timesheetFile) Then
                         fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(timesheetFile), 0, 0, False, True)
                         email.Attachments.Add(New EmailMessage.Attachment(StringTable.StringTable.GetMessageText(369912), fileStream))
@@ -384,9 +384,9 @@ Friend Class PayrollExportForm
                 End If
 
                 For attachmentIndex = 0 To attachmentNames.Count - 1
-                    If System.IO.File.Exists(_comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342)) Then
-                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(_comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342)), 0, 0, False, True)
-                        email.Attachments.Add(New EmailMessage.Attachment(_comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342), fileStream))
+                    If System.IO.File.Exists(_comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342)) Then
+                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(_comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342)), 0, 0, False, True)
+                        email.Attachments.Add(New EmailMessage.Attachment(_comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342), fileStream))
                         fileStream.Close()
                     End If
                 Next

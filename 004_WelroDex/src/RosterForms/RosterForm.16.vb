@@ -56,7 +56,7 @@ Namespace RosterForms
                     ' A failed file delete is ignored, so the finalised entry and the roster
                     ' itself are still removed.
                     Try
-                        DeleteFilesMatching(_comodFiles.Paths.Roster(GetSessionHost(), Cloud.Session.modSession.Username), filePattern)
+                        DeleteFilesMatching(_comodFiles.Paths.Roster(GetSessionHost(), WelroDex.Cloud.Session.modSession.Username), filePattern)
                     Catch ex As Exception
                     End Try
                 Else
@@ -65,7 +65,7 @@ Namespace RosterForms
                         Return
                     End If
                     Try
-                        _comodMain.DeleteFiles(GetRosterPath(_comodFiles.Paths, GetSessionHost(), Cloud.Session.modSession.Username), filePattern)
+                        _comodMain.DeleteFiles(GetRosterPath(_comodFiles.Paths, GetSessionHost(), WelroDex.Cloud.Session.modSession.Username), filePattern)
                     Catch ex As Exception
                     End Try
                 End If
@@ -93,12 +93,12 @@ Namespace RosterForms
                 ' isValid is set only for normal rosters, so templates are never republished.
                 isValid = False
                 If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
-                    RosterUtilsv2_0.modAPIRosterv2_0.Delete(Me, Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, True)
+                    RosterUtilsv2_0.modAPIRosterv2_0.Delete(Me, WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, True)
                     ' Days is cleared so the in-memory roster matches the deleted one.
                     _currentRoster2.Days = New Roster.DayList()
                     isValid = IsRosterValid(StaffRoster)
                 Else
-                    RosterUtilsv2_0._Template.modAPITemplate.Delete(Me, Cloud.Session.modSession.Username, App.RosterHelpers.DepartmentFilter, True)
+                    RosterUtilsv2_0._Template.modAPITemplate.Delete(Me, WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.DepartmentFilter, True)
                     _currentRoster2.Days = New Roster.DayList()
                 End If
 
@@ -126,7 +126,7 @@ Namespace RosterForms
                     ' The cleared roster is published to these departments before the stored
                     ' published snapshot for the date is removed.
                     App.RosterHelpers.PublishRosterChanges(_currentRoster2, Nothing, departments)
-                    DeletePublishedSnapshot(Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate)
+                    DeletePublishedSnapshot(WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate)
                 End If
 
                 DeleteRosterFile(False)

@@ -32,12 +32,12 @@ Partial Friend Class RosterEditor
         App.RosterHelpers.IsReadOnly = Published
 
         btnSave.Enabled = Not App.RosterHelpers.IsReadOnly
-        btnBack.Enabled = Not App.RosterHelpers.IsReadOnly
+        nbClose.Enabled = Not App.RosterHelpers.IsReadOnly
 
         App.RosterHelpers.RosterType = roType
         App.RosterHelpers.IsLocked = True
 
-        btnLockRoster.Text = CStr(GetObjectByIndex(997410))
+        btnPublish.Text = CStr(GetObjectByIndex(997410))
         btnPublish.Enabled = True
 
 10103:   If roType <> modEnums.enumRosterType.NORMAL_ROSTER Then
@@ -63,10 +63,10 @@ Partial Friend Class RosterEditor
 10176:               btnPublish.Visible = (_comodFiles.GlobalSettings.Roster.Publish <> modEnums.enmRosterPublishOptions.NO_PUBLISH)
 
                     If WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.Published(CurrentRoster) Then
-                        btnLockRoster.Text = StringTable.StringTable.GetMessageText(997898)
+                        btnPublish.Text = StringTable.StringTable.GetMessageText(997898)
                     End If
 
-                    btnFinalise.Enabled = _comodFiles.Access.IsAdministrator OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
+                    nlbtnFinalise.Enabled = _comodFiles.Access.IsAdmin() OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
 
                 End If
 
@@ -77,7 +77,7 @@ Partial Friend Class RosterEditor
                 Me.Text = GetObjectByIndex(997920) & IIf(_comodFiles.GarviDex.FortnightlyRoster, GetObjectByIndex(246902), StringTable.StringTable.GetMessageText(246926)) & App.RosterHelpers.RotationWeek2 & "]"
 
                 btnPublish.Visible = False
-                btnFinalise.Visible = False
+                nlbtnFinalise.Visible = False
 
             Case modEnums.enumRosterType.TEMPLATE
 
@@ -87,7 +87,7 @@ Partial Friend Class RosterEditor
 
                 btnPublish.Visible = CanPublish
 
-                btnFinalise.Enabled = _comodFiles.Access.IsAdministrator OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
+                nlbtnFinalise.Enabled = _comodFiles.Access.IsAdmin() OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
 
         End Select
 
@@ -106,8 +106,8 @@ Partial Friend Class RosterEditor
         _isLoading = True
 
         chkRosterByStaffMember.Checked = _comodFiles.LocOpts.Roster.LastSelectedRosterByEmployee
-        btnAdd.Visible = Not chkRosterByStaffMember.Checked
-        btnCopyTo.Visible = chkRosterByStaffMember.Checked
+        nbtAdd.Visible = Not chkRosterByStaffMember.Checked
+        nbtCopyTo.Visible = chkRosterByStaffMember.Checked
 
         _isLoading = False
 
@@ -130,13 +130,13 @@ Partial Friend Class RosterEditor
 
         If App.RosterHelpers.RosterType = modEnums.enumRosterType.TEMPLATE Then
 
-10205:       btnBack.Text = "&Home"
-10202:       btnBack.Visible = True
+10205:       nbClose.Text = "&Home"
+10202:       nbClose.Visible = True
 
         ElseIf App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
 
-10206:       btnBack.Text = "&Back"
-            btnBack.Visible = True
+10206:       nbClose.Text = "&Back"
+            nbClose.Visible = True
 
         Else
 
@@ -177,7 +177,7 @@ Partial Friend Class RosterEditor
         End If
 
         ' This only warns a restricted user. Buttons are not changed here.
-        If Not _comodFiles.Access.IsAdministrator AndAlso _comodFiles.Access.Allowed(enumUserPerm.DENY_MODIFY_ROSTERS) Then
+        If Not _comodFiles.Access.IsAdmin() AndAlso _comodFiles.Access.Allowed(enumUserPerm.DENY_MODIFY_ROSTERS) Then
 
             MessageBox.Show(Me, CStr(GetObjectByIndex(997958)) & rosterText & CStr(GetObjectByIndex(998044)) & rosterText & CStr(GetObjectByIndex(17374)), CStr(GetObjectByIndex(143256)), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
 
@@ -251,7 +251,7 @@ Partial Friend Class RosterEditor
 
         ' Neighbouring days are fetched only for normal rosters with FullDayBusinessHours.
         ' Otherwise both Day objects stay new and empty, and RefreshLastAndFirstDays is skipped.
-        If App.RosterHelpers.RosterType <> modEnums.enumRosterType.NORMAL_ROSTER OrElse Not _comodFiles.GarviDex.FullDayBusinessHours Then
+        If App.RosterHelpers.RosterType <> modEnums.enumRosterType.NORMAL_ROSTER OrElse Not _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
 
             RECORDCHANGES = False
 

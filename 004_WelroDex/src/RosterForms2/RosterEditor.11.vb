@@ -251,7 +251,7 @@ Namespace RosterForms2
             UpdateHoursAndCostLabels()
 
             If chkRosterByStaffMember.Checked Then
-                scrDays.SetDefaults("COLUMNLIST")
+                scrDays.SetSearchText(StringTable.StringTable.GetMessageText(996858))
             Else
                 CType(GetDaysScrollBar(Me), ClientControls.ButtonListPanel).SetSearchText(StringTable.StringTable.GetMessageText(32112))
             End If

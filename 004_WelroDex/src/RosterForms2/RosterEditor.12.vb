@@ -194,10 +194,10 @@ Partial Friend Class RosterEditor
         Dim dayCount_Week1 As Integer
         Dim shiftCount_Week1 As Integer
 
-        str = cboCopyWeek.Text
+        str = cboCopyFrom.Text
         ' The box is cleared at once, so it works as a command list and the same action can be
         ' chosen again.
-        cboCopyWeek.Text = ""
+        cboCopyFrom.Text = ""
 
         Select Case str
             Case RosterCalculations.RosterHelpers.FirstLabel

@@ -45,7 +45,7 @@ Partial Class RosterEditor
 
                 For iIndex = 0 To iMaxShift
                     sStaffCode = CurrentRoster.Days(dtDay).Shifts(iIndex).StaffCode
-                    iStaff = _comodFiles.StaffAPI.GetByCode(sStaffCode, True)
+                    iStaff = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(_comodFiles.StaffAPI, sStaffCode, True)
                     ' A code with no matching staff record gives -1, and that shift is skipped.
                     If iStaff <> -1 Then
                         staffItem = _comodFiles.StaffAPI.Items(iStaff)
@@ -192,7 +192,7 @@ Partial Class RosterEditor
 
         End If
 
-        lblPublicHoliday.Visible = bPubHol
+        lbPublicHoliday.Visible = bPubHol
 
     End Sub
 
@@ -215,7 +215,7 @@ Partial Class RosterEditor
         _comodFiles.LocOpts.Roster.LastSelectedRosterByEmployee = chkRosterByStaffMember.Checked
         SaveLocalOptions(Me.ParentForm)
 
-        btnCopyTo.Visible = chkRosterByStaffMember.Checked
+        nbtCopyTo.Visible = chkRosterByStaffMember.Checked
 
         ExtSetRosterByEmployee(chkRosterByStaffMember.Checked)
 
@@ -268,7 +268,7 @@ Partial Class RosterEditor
 
     Private Sub OnReloadRoster(ByVal sender As Object, ByVal e As EventArgs)
         ' The save file is taken before the undo/redo state is updated.
-        Dim sLastSaveFilePath As String = _comodMain.rstUndoRedo.LastSaveFile
+        Dim sLastSaveFilePath As String = _comodMain.rstUndoRedo.PrevSaveFile()
 
         UpdateUndoRedoState()
 

@@ -41,8 +41,8 @@ Partial Friend Class RosterEditor
                 ' A published Standard roster whose shifts differ from the generated roster is not
                 ' saved, and the screen stays open after the notice.
                 If RosterUtilsv2_0.modAPIRosterv2_0.Published(CurrentRoster) Then
-                    If RosterHelpers.RosterType = RosterHelpers.RosterType2.Standard Then
-                        If RosterComparison.HasDifferencesV2_1(GeneratedRoster, CurrentRoster, Access.AccessibleDepartments()) Then
+                    If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
+                        If RosterComparison.HasDifferencesV2_1(GeneratedRoster, CurrentRoster, _comodFiles.Access.AccessibleDepartments()) Then
                             MessageBoxCompat.ShowMessage(Me, "Roster finalised.", MsgBoxStyle.OkOnly, Nothing)
                             Exit Sub
                         End If
@@ -87,7 +87,7 @@ Partial Friend Class RosterEditor
 
         ' Reached only after a successful save, a discard, or an unchanged roster not stopped at
         ' the budget prompt.
-        RosterHelpers.SetRosterOpen(False)
+        RosterHelpers.IsLocked = False
         RaiseNeedsCloseEvent()
 
     End Sub
@@ -104,13 +104,13 @@ Partial Friend Class RosterEditor
             nbtAdd.Enabled = True
             Me.cboCopyFrom.Enabled = True
             display = True
-        ElseIf MessageBox.Show(Me, "" & If(RosterHelpers.RosterType = RosterHelpers.RosterType2.Standard, "", "") & "" & If(RosterHelpers.RosterType = RosterHelpers.RosterType2.Standard, "", "") & "", If(RosterHelpers.RosterType = RosterHelpers.RosterType2.Standard, "Confirm", "Confirm"), Windows.Forms.MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
+        ElseIf MessageBox.Show(Me, "" & If(RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER, "", "") & "" & If(RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER, "", "") & "", If(RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER, "Confirm", "Confirm"), Windows.Forms.MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
             nlbtnFinalise.Text = "Unfinalise"
             nlbtnFinalise.Style = NewButton.NewButtonStyle.LOCK
             CurrentRoster.Finalised = True
             ' Once finalised, only administrators or users without the deny-unfinalise permission
             ' can unfinalise.
-            nlbtnFinalise.Enabled = Access.IsAdministrator OrElse Not Access.HasPermission(enumUserPerm.DENY_UNFINALISE_ROSTERS)
+            nlbtnFinalise.Enabled = _comodFiles.Access.IsAdmin() OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
             nbtAdd.Enabled = False
             Me.cboCopyFrom.Enabled = False
             display = True
@@ -120,7 +120,7 @@ Partial Friend Class RosterEditor
         If display Then
             ' Can only disable Delete, never enable it.
             If btnDelete.Enabled Then
-                btnDelete.Enabled = Access.DeleteRosters
+                btnDelete.Enabled = CanDelete(_comodFiles.Access)
             End If
 
             mbChangedForNewLook = True
@@ -140,9 +140,9 @@ Partial Friend Class RosterEditor
     Public Overrides Function IsShiftsChanged() As Boolean
 #Region "Check if a roster shift was changed"
 
-        If RosterHelpers.RosterType = RosterHelpers.RosterType2.Standard Then
+        If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
             ' Only Standard rosters are compared; other types always report no change.
-            Return RosterComparison.HasDifferencesV2_1(GeneratedRoster, CurrentRoster, Access.AccessibleDepartments())
+            Return RosterComparison.HasDifferencesV2_1(GeneratedRoster, CurrentRoster, _comodFiles.Access.AccessibleDepartments())
         End If
         Return False
 

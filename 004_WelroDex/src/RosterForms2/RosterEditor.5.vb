@@ -60,7 +60,7 @@ Namespace RosterForms2
 
         Public Sub LoadDepartmentFilters()
 
-            RosterCalculations.RosterHelpers.LoadSortCombos(Me.cboSort, Me.cboCopyFrom, Me._submittedRecord)
+            RosterCalculations.RosterHelpers.PopulateColumnCombos(Me.cboSort, Me.cboCopyFrom, Me._submittedRecord)
 
             ' The department combo shows check boxes only when several departments may be chosen.
             cboDepartments.CheckBoxes = _comodFiles.GlobalSettings.Roster.MultiDepts

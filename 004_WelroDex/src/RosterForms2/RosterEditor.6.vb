@@ -20,7 +20,7 @@ Namespace RosterForms2
                 End If
                 ' Starts an empty generated roster for the copy's department and end date. The
                 ' stored-data path gets it from ReadTemplate instead.
-                GeneratedRoster = New Roster(CurrentRoster.Department, CurrentRoster.EndDate)
+                GeneratedRoster = New Roster(CurrentRoster.StartDate, CurrentRoster.EndDate)
             Else
                 Dim ownerForm As Form = Me.ParentForm
                 ' On a failed read the method returns before the editor is touched.
@@ -30,7 +30,7 @@ Namespace RosterForms2
             End If
             ' The load may already have set isReadOnly; this only adds to it. Admins are never
             ' made read-only by DENY_MODIFY_ROSTERS alone.
-            isReadOnly = isReadOnly OrElse (Not Access.IsAdmin() AndAlso Access.Allowed(enumUserPerm.DENY_MODIFY_ROSTERS))
+            isReadOnly = isReadOnly OrElse (Not _comodFiles.Access.IsAdmin() AndAlso _comodFiles.Access.Allowed(enumUserPerm.DENY_MODIFY_ROSTERS))
             ' Refresh stays blocked until UnblockCallsToRefreshMe below, so the editor is not
             ' redrawn while it is half initialised.
             BlockCallsToRefreshMe()
@@ -40,7 +40,7 @@ Namespace RosterForms2
             If CurrentRoster.Finalised Then
                 If IsShown(btnDelete) Then
                     ' Delete stays hidden unless it was already shown and CanDelete allows it.
-                    SetShown(GetDeleteControl(Me), CanDelete(Access))
+                    SetShown(GetDeleteControl(Me), CanDelete(_comodFiles.Access))
                 End If
                 GetFinaliseButton(Me).Text = StringTable.StringTable.GetMessageText(982756)
                 nlbtnFinalise.Style = NewButton.NewButtonStyle.LOCK
@@ -70,14 +70,14 @@ Namespace RosterForms2
                 Else
                     CurrentRoster = JSONDeserialise(Of Roster)(JSONSerialise(sourceRoster, New String() {}))
                 End If
-                GeneratedRoster = New Roster(CurrentRoster.Department, CurrentRoster.EndDate)
+                GeneratedRoster = New Roster(CurrentRoster.StartDate, CurrentRoster.EndDate)
             Else
                 Dim ownerForm As Form = Me.ParentForm
                 If Not _comodSerialise.ReadRotatingRoster(ownerForm, App.RosterHelpers.RosterDate, rosterNumber, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Nothing, Nothing, GeneratedRoster, CurrentRoster, Nothing, True, True, isReadOnly, True, True) Then
                     Return False
                 End If
             End If
-            isReadOnly = isReadOnly OrElse (Not Access.IsAdmin() AndAlso Access.Allowed(enumUserPerm.DENY_MODIFY_ROSTERS))
+            isReadOnly = isReadOnly OrElse (Not _comodFiles.Access.IsAdmin() AndAlso _comodFiles.Access.Allowed(enumUserPerm.DENY_MODIFY_ROSTERS))
             BlockCallsToRefreshMe()
             InitialiseRoster(modEnums.enumRosterType.ROTATING_ROSTER, isReadOnly, rosterNumber, "", True)
             If sourceRoster Is Nothing Then

@@ -62,7 +62,7 @@ Partial Friend Class RosterEditor
             endDate = rosterStart.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
             generated = New Roster(rosterStart, endDate)
             generateFailed = False
-            RosterSync2.RosterSyncHelpers.GenerateRoster(Cloud.Session.modSession.Username, generated, generateFailed, -1, -1)
+            RosterSync2.RosterSyncHelpers.ImportRosterFromSimpleSalon(WelroDex.Cloud.Session.modSession.Username, generated, generateFailed, -1, -1)
             ' On failure nothing below runs, so CurrentRoster keeps its previous content.
             If generateFailed Then
                 QcYjqLa0Irl0hjHtZwJ.AutoRosterState.IsReady = True

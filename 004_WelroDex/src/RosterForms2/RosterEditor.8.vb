@@ -137,7 +137,7 @@ Partial Friend Class RosterEditor
             lstTopGrid.Add(dt.AddDays(intDayIndex).ToString("dd/MM/yyyy") & " (" & dt.AddDays(intDayIndex).DayOfWeek.ToString.Substring(0, 3) & ")")
         Next intDayIndex
 
-        scrDays.SetColumnHeadings(lstTopGrid)
+        scrDays.SetItems(lstTopGrid)
 
         Using oDelay As New DelayCursor(Me)
             App.RosterHelpers.IsReadOnly = False
@@ -155,21 +155,21 @@ Partial Friend Class RosterEditor
             ' With no roster passed in, the roster and staff are read for the whole period.
             If rosterin Is Nothing Then
                 If _comodFiles.GarviDex.AllowRosterUpdateAfterConfirmed Then
-                    If Not ReadWithStaff(Me.ParentForm, Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), GeneratedRoster, CurrentRoster, _comodFiles.StaffAPI, False) Then
+                    If Not ReadWithStaff(Me.ParentForm, WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), GeneratedRoster, CurrentRoster, _comodFiles.StaffAPI, False) Then
                         UnblockCallsToRefreshMe(False)
                         Me.Cursor = Cursors.Default
                         Return False
                     End If
                     App.RosterHelpers.CurrentStaff = ConvertToclStaffForPrinting(_comodFiles.StaffAPI)
                 Else
-                    If Not ReadWithStaff(Me.ParentForm, Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), GeneratedRoster, CurrentRoster, _comodFiles.StaffAPI, False) Then
+                    If Not ReadWithStaff(Me.ParentForm, WelroDex.Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), GeneratedRoster, CurrentRoster, _comodFiles.StaffAPI, False) Then
                         UnblockCallsToRefreshMe(False)
                         Me.Cursor = Cursors.Default
                         Return False
                     End If
                     App.RosterHelpers.CurrentStaff = ConvertToclStaffForPrinting(_comodFiles.StaffAPI)
 
-                    TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(Me.ParentForm, Cloud.Session.modSession.Username, TimesheetType.ORIGINAL, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, _timesheet, False)
+                    TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(Me.ParentForm, WelroDex.Cloud.Session.modSession.Username, TimesheetType.ORIGINAL, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, _timesheet, False)
                     _submittedRecord = ConvertToclSubmittedForPrinting(App.RosterHelpers.RosterDate, _timesheet, False, Nothing)
                 End If
             Else
@@ -181,14 +181,14 @@ Partial Friend Class RosterEditor
                 Else
                     CurrentRoster = JSONDeserialise(Of ObsaTo.Core.Roster)(JSONSerialise(rosterin))
                 End If
-                GeneratedRoster = New ObsaTo.Core.Roster(CurrentRoster.StartDate, CurrentRoster.Staff)
+                GeneratedRoster = New ObsaTo.Core.Roster(CurrentRoster.StartDate, CurrentRoster.EndDate)
             End If
 
             ' Users with full access are never made read-only by the deny-modify permission.
-            bReadOnly = bReadOnly OrElse (Not _comodFiles.Access.FullAccess AndAlso _comodFiles.Access.HasPermission(enumUserPerm.DENY_MODIFY_ROSTERS))
+            bReadOnly = bReadOnly OrElse (Not _comodFiles.Access.IsAdmin() AndAlso _comodFiles.Access.Allowed(enumUserPerm.DENY_MODIFY_ROSTERS))
 
             If _comodFiles.Access.LoadAllSites Then
-                App.RosterHelpers.arrPHsThisWeek = New List(Of App.RosterHelpers.RosterEntry)
+                App.RosterHelpers.RosterEntries = New List(Of App.RosterHelpers.RosterEntry)
                 LoadSitesAndSettings(App.RosterHelpers.RosterDate)
             End If
 
@@ -220,8 +220,8 @@ Partial Friend Class RosterEditor
                 ' If any day is confirmed, unfinalising is limited to a system engineer. This and
                 ' the finalised check below can only turn the button off, never on.
                 If _submittedRecord.DayIsConfirmed(intDay) Then
-                    If nlbtnUnfinalise.Enabled Then
-                        nlbtnUnfinalise.Enabled = _comodFiles.Access.LoggedInAsSystemEngineer()
+                    If nlbtnFinalise.Enabled Then
+                        nlbtnFinalise.Enabled = _comodFiles.Access.LoggedInAsSystemEngineer()
                     End If
                     Exit For
                 End If
@@ -229,12 +229,12 @@ Partial Friend Class RosterEditor
 
             ' A finalised roster locks adding, copying, undo and redo.
             If CurrentRoster.Finalised Then
-                If nlbtnUnfinalise.Enabled Then
-                    nlbtnUnfinalise.Enabled = _comodFiles.Access.CanUnfinalise
+                If nlbtnFinalise.Enabled Then
+                    nlbtnFinalise.Enabled = _comodFiles.Access.IsAdmin() OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
                 End If
                 nlbtnFinalise.Text = ""
-                nlbtnFinalise.ButtonStyle = NewButton.NewButtonStyle.LOCK
-                nlbtnAdd.Enabled = False
+                nlbtnFinalise.Style = NewButton.NewButtonStyle.LOCK
+                nbtAdd.Enabled = False
                 btnCopyFrom.Enabled = False
                 nbtRedo.Enabled = False
                 nbtUndo.Enabled = False

@@ -227,7 +227,7 @@ Partial Friend Class RosterEditor
 
         xClRoster = ConvertRosterForPrinting2(dLogDate, xRoster)
 
-        App.RosterHelpers.AvailStaffList.Add(New App.RosterHelpers.RosterEntry(xItem, xClRoster, _comodFiles.Avail, xSingleStaff))
+        App.RosterHelpers.RosterEntries.Add(New App.RosterHelpers.RosterEntry(xItem, xClRoster, _comodFiles.Avail, xSingleStaff))
 
     End Sub
 

@@ -557,7 +557,7 @@ Partial Friend Class RosterEditor
     End Sub
 
     Friend Shared Sub SetPanelButtonWidth(ByVal target As Object, ByVal value As Integer)
-        DirectCast(target, Control).Width = value
+        DirectCast(target, ClientControls.ButtonListPanel).SetButtonWidthValue(value)
     End Sub
 
     Friend Shared Sub SetPrintButton(ByVal target As Object, ByVal value As Object)

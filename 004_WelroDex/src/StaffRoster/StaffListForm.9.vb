@@ -92,7 +92,7 @@ Partial Friend Class StaffListForm
 
         ' When the session user matches the stored credentials, the first store is picked.
         ' Otherwise the store whose display text matches the filter text is picked.
-        If Cloud.Session.modSession.Username = _comodFiles.AppCredentials.Username Then
+        If WelroDex.Cloud.Session.modSession.Username = _comodFiles.AppCredentials.Username Then
             Me.cboStore.SelectFirstItem(False)
         Else
             Me.cboStore.SelectByDisplayString(_filterText, True, False)

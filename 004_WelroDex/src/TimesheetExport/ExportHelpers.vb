@@ -38,7 +38,7 @@ Module ExportHelpers
             _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
         submittedItem = New clSubmittedItem(_comodFiles.GarviDex.Sites(0).Server, _
         _comodFiles.GarviDex.Sites(0).Password, companyFile, myobAdvanced, submitted, _
-                              apiTimesheet, Cloud.Session.modSession.Username, _
+                              apiTimesheet, WelroDex.Cloud.Session.modSession.Username, _
                             _comodFiles.GarviDex.Sites(0).FullSiteName, startDate, _
                               Not _comodFiles.GarviDex.FortnightlyTimesheet, "", _
                               If(settings.PayrollFormat = modEnums.enmPayrollFormat.E_PAYROLL_CSV, _
@@ -58,7 +58,7 @@ Module ExportHelpers
         End If
 
         If useTimesheetFolder Then
-            exportPath = _comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username)
+            exportPath = _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username)
             exporter.PerformExport(owner, runningParallel, settings, myob, exportPath, _
                 apiPayDetails, _comodFiles.StaffAPI, submittedItem, exported, "", "", _
                 _comodMain.GetMYOBJobSplitType(settings.PayrollFormat, myob), App.RosterHelpers.HeaderTitle, App.RosterHelpers.HeaderSubtitle, _
@@ -322,7 +322,7 @@ clStaff, ByRef apiStaff As StaffList, ByVal forPrinting As Boolean)
         errorText = ""
         Dim award As CustomisedAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(submitted, _
         _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
-        Dim written As Boolean = tabsExporter.WriteXML(owner, Cloud.Session.modSession.Username, _
+        Dim written As Boolean = tabsExporter.WriteXML(owner, WelroDex.Cloud.Session.modSession.Username, _
                               payGroup, Not _comodFiles.GarviDex.FortnightlyTimesheet, _
             _comodFiles.GarviDex.Sites(0).FullSiteName, App.RosterHelpers.CurrentStaff, _
             _comodFiles.LocOpts.Time.ExportDirectory, startDate, _
@@ -440,7 +440,7 @@ award As CustomisedAward
         _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
         ' An empty department list is passed. Weekly mode is the inverse of the fortnightly
         ' setting.
-        Return exporter.WriteFile(owner, Cloud.Session.modSession.Username, _
+        Return exporter.WriteFile(owner, WelroDex.Cloud.Session.modSession.Username, _
                                              New List(Of clGarviDexSettings.clDepartment), _
                 App.RosterHelpers.CurrentStaff, exportPath, startDate, _
                     submitted, Not _comodFiles.GarviDex.FortnightlyTimesheet, False, _
@@ -477,7 +477,7 @@ award As CustomisedAward
         Dim award As CustomisedAward = _
             _comodMain.UseCustomisedAwardFromTimesheetOrServer(submitted, _
             _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
-        Dim written As Boolean = tabsExporter.WriteXML(owner, Cloud.Session.modSession.Username, _
+        Dim written As Boolean = tabsExporter.WriteXML(owner, WelroDex.Cloud.Session.modSession.Username, _
                _comodFiles.Groups.GetPayGroupAt(startDate), _
                            Not _comodFiles.GarviDex.FortnightlyTimesheet, "", _
                            App.RosterHelpers.CurrentStaff, exportPath, startDate, _
@@ -749,8 +749,8 @@ award As CustomisedAward
     Private Function GetExportPath(ByVal useTimesheetFolder As Boolean, _
             ByVal owner As Form) As String
         Dim exportPath As String, memoryStickForm As frmMemoryStick
-        exportPath$ = _comodFiles.Paths.Timesheet(Cloud.Session.modSession.Host, _
-            Cloud.Session.modSession.Username)
+        exportPath$ = _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, _
+            WelroDex.Cloud.Session.modSession.Username)
         ' The timesheet folder is returned without checking that it exists.
         If useTimesheetFolder Then
             Return exportPath$

@@ -287,5 +287,25 @@ Partial Public Class ClockOnRoleReport
     Friend Shared Function IsLeaveBookingEnabled() As Boolean
         Return _comodMain.gLeaveBookingEnabled()
     End Function
+
+    ''' <summary>
+    ''' Binds the staff combo to an empty table with the code and name columns, selecting no one.
+    ''' RefreshInfo adds each site's staff to that table.
+    ''' </summary>
+    Public Sub LoadStaffList()
+        Dim staffTable As New DataTable
+        staffTable.Columns.Add(CStr(GetResourceText(245602)))
+        staffTable.Columns.Add(CStr(GetResourceText(29224)))
+        Dim wasLoading As Boolean = Not IsLoaded
+        IsLoaded = True
+        Try
+            cmbStaffList.DataSource = staffTable
+            cmbStaffList.DisplayMember = staffTable.Columns(1).ColumnName
+            cmbStaffList.ValueMember = staffTable.Columns(0).ColumnName
+            cmbStaffList.SelectedIndex = -1
+        Finally
+            If wasLoading Then IsLoaded = False
+        End Try
+    End Sub
 End Class
 End Namespace

@@ -140,6 +140,8 @@ Partial Public Class RosterStrip
         HIDE
         FLIPPED
         NORMAL
+        ' The upright display, as the clock-mark drawing names it.
+        STANDARD = NORMAL
     End Enum
 
     Private Class GridSettings

@@ -24,7 +24,7 @@ Partial Public Class RosterStrip
                     ' Department menu items are recognised by a name starting with "d". Their Tag
                     ' holds the department index.
                     If mnuRightClick.Items(j).Name.Substring(0, 1) = "d" Then
-                        If Session.modSession.Username = "admin" AndAlso mnuRightClick.Items(j).Name = "AddNewSplit" Then
+                        If Cloud.Session.modSession.Username = "admin" AndAlso mnuRightClick.Items(j).Name = "AddNewSplit" Then
                             Dim oMenu As ToolStripMenuItem = CType(mnuRightClick.Items(j), ToolStripMenuItem)
                             For jj As Integer = 0 To oMenu.DropDownItems.Count - 1
                                 Dim sDeptName As String = oMenu.DropDownItems(jj).Text
@@ -162,7 +162,7 @@ Partial Public Class RosterStrip
                 Else
                     Dim oMenu As ToolStripMenuItem = CType(mnuRightClick.Items(j), ToolStripMenuItem)
                     If oMenu.DropDownItems.Count > 0 Then
-                        If Session.modSession.Username = "admin" AndAlso oMenu.Name = "AddNewSplit" Then
+                        If Cloud.Session.modSession.Username = "admin" AndAlso oMenu.Name = "AddNewSplit" Then
                             For jj As Integer = 0 To oMenu.DropDownItems.Count - 1
                                 Dim oDropMenu As ToolStripMenuItem = CType(oMenu.DropDownItems(jj), ToolStripMenuItem)
                                 For kk As Integer = 0 To oDropMenu.DropDownItems.Count - 1

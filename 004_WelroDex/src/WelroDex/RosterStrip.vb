@@ -139,6 +139,98 @@ Partial Public Class RosterStrip
     Friend Shared Function ToRectangleF(ByVal rect As Rectangle) As RectangleF
         Return rect
     End Function
+
+    ' The signed-in user's department access, read by the department menu.
+    Private Shared ReadOnly Property RestrictDepartments As Boolean
+        Get
+            Return _comodFiles.Access.RestrictDepartments
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property IsSystemEngineer As Boolean
+        Get
+            Return _comodFiles.Access.IsSystemEngineer
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property Users As List(Of clAccess.User)
+        Get
+            Return _comodFiles.Access.Users
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property LoggedInUserIndex As Integer
+        Get
+            Return _comodFiles.Access.LoggedInUserIndex
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A copy of a neighbouring day's split, cut to at most MaxMinutes long (a split running
+    ''' past the day boundary keeps only its first MaxMinutes).
+    ''' </summary>
+    Private Shared Function MinSpanSize(ByVal span As clPeriod, ByVal maxMinutes As Integer) As clPeriod
+        Dim copy As New clPeriod(span)
+        If copy.Minutes > maxMinutes Then copy.EndTime = copy.StartTime + maxMinutes
+        Return copy
+    End Function
+
+    Private Shared Function CheckIfPeriodsOverlap(ByVal first As clPeriod, ByVal second As clPeriod) As Integer
+        Return first.OverlapMinutes(second)
+    End Function
+
+    Private Shared Function OverlapPeriods(ByVal first As clPeriod, ByVal second As clPeriod, ByVal includeBounds As Boolean) As Boolean
+        If first.OverlapMinutes(second) > 0 Then Return True
+        Return includeBounds AndAlso (first.Contains(second.StartTime, True) OrElse second.Contains(first.StartTime, True))
+    End Function
+
+    ''' <summary>Department items of the right-click menu, and its separator, are named from this.</summary>
+    Private Const sseparator As String = "d"
+
+    ' The pieces of the message raised for a split index past the strip's splits.
+    Private Const lmGetSplit As String = "GetSplit("
+    Private Const lmGetRoleType As String = "GetRoleType("
+    Private Const lmEndShiftType As String = "GetEndShiftType("
+    Private Const lmDepartment As String = "GetDepartment("
+    Private Const lmInvalidIndex As String = "): invalid index, the strip has "
+    Private Const lmClosBra As String = " splits"
+
+    Friend Shared Function IsTimeEqual(ByVal time As clTime, ByVal other As clTime) As Boolean
+        Return time = other
+    End Function
+
+    Friend Shared Function IsTimeAfter(ByVal time As clTime, ByVal other As clTime) As Boolean
+        Return time > other
+    End Function
+
+    Friend Shared Function GetLightLightColor(ByVal colour As Color) As Color
+        Return ControlPaint.LightLight(colour)
+    End Function
+
+    Friend Shared Sub DrawRectangleOutline(ByVal canvas As Object, ByVal pen As Pen, ByVal rect As Rectangle)
+        DirectCast(canvas, Graphics).DrawRectangle(pen, rect)
+    End Sub
+
+    Friend Shared Function PeriodToString(ByVal span As Object, ByVal shortTimes As Boolean) As Object
+        Return DirectCast(span, clPeriod).ToString(shortTimes)
+    End Function
+
+    Friend Shared Sub SetControlToolTip(ByVal tip As Object, ByVal control As Control, ByVal text As String)
+        DirectCast(tip, ToolTip).SetToolTip(control, text)
+    End Sub
+
+    Friend Shared Function CloneFont(ByVal font As Font) As Object
+        Return font.Clone()
+    End Function
+
+    ''' <summary>The size the text takes in the font, wrapped to the layout area.</summary>
+    Friend Shared Function MeasureTextSize(ByVal canvas As Object, ByVal text As Object, ByVal textFont As Object, ByVal layoutArea As SizeF) As SizeF
+        Return DirectCast(canvas, Graphics).MeasureString(CStr(text), DirectCast(textFont, Font), layoutArea)
+    End Function
+
+    Friend Shared Sub DrawTextInRectangle(ByVal canvas As Object, ByVal text As String, ByVal font As Font, ByVal brush As Brush, ByVal layout As RectangleF, ByVal format As StringFormat)
+        DirectCast(canvas, Graphics).DrawString(text, font, brush, layout, format)
+    End Sub
 End Class
 
 End Namespace

@@ -90,6 +90,12 @@ Partial Public Class RosterStripAPIv2_0
     Private mcolInvalidText As Color   'Invalid roster period Text colour
     Private mcolInvalidFill As Color   'Invalid roster period background fill colour
     Private mClockMarks() As ClockMark  'Clocking marks within current time-frame
+    ''' <summary>The clocking marks shown on the strip, as set by SetClockTimes; Nothing when none.</summary>
+    Public ReadOnly Property Clocks As ClockMark()
+        Get
+            Return mClockMarks
+        End Get
+    End Property
     Private msActionText As String  'Last Action Taken
     Private msDeptForNewSplits As String  'Department assigned default for new splits
     Private msSoleDepartment As String  'The department assigned to this strip regardless of what the overall system has been set at.

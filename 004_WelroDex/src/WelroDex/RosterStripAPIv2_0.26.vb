@@ -278,5 +278,35 @@ Partial Public Class RosterStripAPIv2_0
 
 #End Region
 
+#Region "Class : SortComparers"
+
+	''' <summary>
+	''' Orders a shift's pieces by start time. CompareTagged orders the tagged copies the same
+	''' way as CompareRosterStarts and CompareTimesheetStarts order the pieces themselves.
+	''' </summary>
+	Private Class SortComparers
+
+		Public Shared ReadOnly [Default] As New SortComparers
+
+		Private Shared Function StartOf(ByVal piece As Object) As Date
+			If TypeOf piece Is ObsaTo.Core.Roster.Split Then Return DirectCast(piece, ObsaTo.Core.Roster.Split).StartTime
+			If TypeOf piece Is ObsaTo.Core.Timesheet.Split Then Return DirectCast(piece, ObsaTo.Core.Timesheet.Split).StartTime
+			Return Date.MinValue
+		End Function
+
+		Public Function CompareTagged(ByVal x As SplitSortEntry, ByVal y As SplitSortEntry) As Integer
+			Return Date.Compare(StartOf(x.Value), StartOf(y.Value))
+		End Function
+
+		Public Function CompareRosterStarts(ByVal x As ObsaTo.Core.Roster.Split, ByVal y As ObsaTo.Core.Roster.Split) As Integer
+			Return Date.Compare(x.StartTime, y.StartTime)
+		End Function
+
+		Public Function CompareTimesheetStarts(ByVal x As ObsaTo.Core.Timesheet.Split, ByVal y As ObsaTo.Core.Timesheet.Split) As Integer
+			Return Date.Compare(x.StartTime, y.StartTime)
+		End Function
+	End Class
+
+#End Region
 End Class
 End Namespace

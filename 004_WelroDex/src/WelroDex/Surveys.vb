@@ -213,6 +213,11 @@ Public Class Surveys
         ''' </summary>
         <NonSerialized> Public SurveyChanged As Boolean = True
         <NonSerialized> Public Action As String = ""
+        ''' <summary>
+        ''' An empty survey, filled afterwards from a stored one.
+        ''' </summary>
+        Sub New()
+        End Sub
         Sub New(SiteCode As String, Name As String, WhoChanged As String, StartDate As Date, EndDate As Date)
             Dim d As Date = Now
             ' The Id comes from the creation time. Two surveys created close enough together to

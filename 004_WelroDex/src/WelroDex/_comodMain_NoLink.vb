@@ -281,6 +281,10 @@ argumentNames As Object, typeArguments As Object, copyBack As Object) As Object
         Return DirectCast(row, clSubmitted.clRow).GetSplitColumnMinutes(ColIndex)
     End Function
 
+    Friend Function GetRowSplitMinutes(row As Object, ColIndex As Integer, DayIndex As Integer) As Single
+        Return DirectCast(row, clSubmitted.clRow).GetSplitColumnMinutes(ColIndex, DayIndex)
+    End Function
+
     Friend Function ApplyCustomisedAward(submitted As Object, award As Object) As Object
         Return UseCustomisedAwardFromTimesheetOrServer(DirectCast(submitted, clSubmitted), DirectCast(award, ObsaTo.Core.CustomisedAward))
     End Function

@@ -388,6 +388,40 @@ Namespace WelroDex
     Return False
   End Function
 
+  ''' <summary>
+  ''' Picks a colour pair no department, role or pay group uses yet. Fill colours are tried
+  ''' around the colour wheel in steps of 137 degrees, so colours picked one after another stay
+  ''' far apart; with Pastellise they are paler and less saturated. The text is black on light
+  ''' fills and white on dark ones. When all 360 are taken the last one tried is returned.
+  ''' </summary>
+  Private Sub GetNextAvailableColours(ByRef outTextColour As Color, ByRef outFillColour As Color)
+    Dim saturation As Double = If(Pastellise, 0.45, 0.75)
+    Dim lightness As Double = If(Pastellise, 0.8, 0.55)
+    For index As Integer = 0 To 359
+      Dim fill As Color = ColourFromHsl((index * 137) Mod 360, saturation, lightness)
+      Dim text As Color = If(fill.GetBrightness() > 0.5F, Color.Black, Color.White)
+      outFillColour = fill
+      outTextColour = text
+      If Not ColourInUse(text.ToArgb, fill.ToArgb) Then Exit Sub
+    Next
+  End Sub
 
+  ''' <summary>An opaque colour from hue (0-360), saturation and lightness (0-1).</summary>
+  Private Shared Function ColourFromHsl(ByVal hue As Double, ByVal saturation As Double, ByVal lightness As Double) As Color
+    Dim chroma As Double = (1 - Math.Abs(2 * lightness - 1)) * saturation
+    Dim h As Double = hue / 60.0
+    Dim x As Double = chroma * (1 - Math.Abs(h Mod 2 - 1))
+    Dim r, g, b As Double
+    Select Case CInt(Math.Floor(h))
+      Case 0 : r = chroma : g = x : b = 0
+      Case 1 : r = x : g = chroma : b = 0
+      Case 2 : r = 0 : g = chroma : b = x
+      Case 3 : r = 0 : g = x : b = chroma
+      Case 4 : r = x : g = 0 : b = chroma
+      Case Else : r = chroma : g = 0 : b = x
+    End Select
+    Dim m As Double = lightness - chroma / 2
+    Return Color.FromArgb(255, CInt(Math.Round((r + m) * 255)), CInt(Math.Round((g + m) * 255)), CInt(Math.Round((b + m) * 255)))
+  End Function
 End Class
 End Namespace

@@ -466,5 +466,8 @@ Public Class clDB_MYOB_Advanced_CSV
 
 	Public Path As String
 
+    ' The error for a site with no company file, in the words the other MYOB exports use.
+    Private Const StrCheckMapSite1 As String = "The company file for the "
+    Private Const StrCheckMapSite2 As String = " has not been set up in MYOB Mapping - unable to upload timesheets. Click on MYOB Mapping for this site on the Utilities menu to set the mapping."
 End Class
 End Namespace

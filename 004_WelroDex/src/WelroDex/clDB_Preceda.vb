@@ -583,5 +583,15 @@ Public Class clDB_Preceda
     End Class
 #End Region
 
+    ''' <summary>The product's name, as the application's assembly gives it.</summary>
+    Private Shared Function BridaToTitle() As String
+        Return My.Application.Info.ProductName
+    End Function
+
+    Private ReadOnly Property IAppInfo_App_Title As String Implements PayrollExporter.IAppInfo.App_Title
+        Get
+            Return App_Title
+        End Get
+    End Property
 End Class
 End Namespace

@@ -136,5 +136,24 @@ Partial Public Class clDalsaLio
     Friend Shared Function GetEntryCount(ByVal list As Object) As Integer
         Return DirectCast(list, ICollection).Count
     End Function
+
+    Friend Shared Function WasTerminatedBefore(ByVal staffEntry As Object, ByVal beforeDate As Date) As Boolean
+        Return DirectCast(staffEntry, clStaff.Entry).WasTerminatedBefore(beforeDate)
+    End Function
+
+    Friend Shared Function IsTimeAfter(ByVal time As Object, ByVal other As Object) As Boolean
+        Return DirectCast(time, clTime) > DirectCast(other, clTime)
+    End Function
+
+    ''' <summary>
+    ''' The day's paid minutes in one role; overtime splits count only when IncludeOverTime is set.
+    ''' </summary>
+    Friend Shared Function GetDayRoleMinutes(ByVal day As Object, ByVal roleName As String, ByVal includeOverTime As Boolean) As Integer
+        Dim minutes As Integer = 0
+        For Each split As clSubmitted.clPaidSplit In DirectCast(day, clSubmitted.clDay).PaidSplits
+            If split.RoleType = roleName AndAlso (includeOverTime OrElse Not split.IsOT) Then minutes += split.Span.Minutes
+        Next
+        Return minutes
+    End Function
 End Class
 End Namespace

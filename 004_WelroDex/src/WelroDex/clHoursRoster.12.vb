@@ -21,6 +21,17 @@ Partial Public Class clHoursRoster
                 Return ReturnValue
             End Get
         End Property
+        ''' <summary>The day's rostered minutes in the given roles (roleless splits always count).</summary>
+        Default Public ReadOnly Property Total(ByVal RolesToInclude As List(Of String)) As Integer
+            Get
+                Return RosteredMinutes(RolesToInclude)
+            End Get
+        End Property
+
+        Public Function GetTotal(ByVal RolesToInclude As List(Of String)) As Integer
+            Return RosteredMinutes(RolesToInclude)
+        End Function
+
         Public ReadOnly Property RosteredMinutes(ByVal RolesToInclude As List(Of String)) As Integer
             Get
                 Dim ReturnValue As Integer = 0

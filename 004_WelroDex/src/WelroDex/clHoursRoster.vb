@@ -57,7 +57,7 @@ Partial Public Class clHoursRoster
         ' The v2 settings are converted to the older format so both fill paths can read them
         ' through GetGarviDexSettings.
         _garviDexSettings = GarviDexSettingsUtilsv2_0.modAPIGarviDexSettingsv2_0.ConvertToOldGarviDexFormat(SiteGarviDex, SiteUserSettings.Departments)
-        _siteSettings = SiteUserSettings
+        _siteSettings = UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertToclSiteSettingsForPrinting(SiteUserSettings)
         SortAscending = SiteUserSettings.Roster.CustomDeptOrder
         _sepNotesByDept = SiteUserSettings.Roster.SepNotesByDept
         _useDailyNotes = SiteUserSettings.Roster.UseDailyNotes
@@ -327,7 +327,7 @@ Partial Public Class clHoursRoster
 
                     ' Staff with no departments are treated as belonging to the first configured
                     ' department, so separated daily notes can still reach them.
-                    If StaffDepts.Count = 0 AndAlso GetGarviDexSettings.DepartmentOption <> enmDepartmentOptions.None AndAlso GetGarviDexSettings.Departments.Count > 0 Then
+                    If StaffDepts.Count = 0 AndAlso GetGarviDexSettings.DepartmentOption <> enmDeptOptions.NO_DEPARTMENTS AndAlso GetGarviDexSettings.Departments.Count > 0 Then
                         StaffDepts.Add(GetGarviDexSettings.Departments(0).Name)
                     End If
 
@@ -518,5 +518,67 @@ Partial Public Class clHoursRoster
 
     End Sub
 
+    ''' <summary>Orders timesheet and pay splits by their start time.</summary>
+    Private Class SortComparers
+
+        Public Shared ReadOnly Instance As New SortComparers
+
+        Public Function CompareTimesheetSplitsByStart(ByVal x As ObsaTo.Core.Timesheet.Split, ByVal y As ObsaTo.Core.Timesheet.Split) As Integer
+            Return Date.Compare(x.StartTime, y.StartTime)
+        End Function
+
+        Public Function ComparePaySplitsByStart(ByVal x As clPays.clSplit, ByVal y As clPays.clSplit) As Integer
+            Return x.Span.StartTime.MinutesSinceMidnight.CompareTo(y.Span.StartTime.MinutesSinceMidnight)
+        End Function
+
+        ''' <summary>As ComparePaySplitsByStart, with equal starts ordered by end time.</summary>
+        Public Function ComparePaySplitsByStartTime(ByVal x As clPays.clSplit, ByVal y As clPays.clSplit) As Integer
+            Dim result As Integer = ComparePaySplitsByStart(x, y)
+            If result <> 0 Then Return result
+            Return x.Span.EndTime.MinutesSinceMidnight.CompareTo(y.Span.EndTime.MinutesSinceMidnight)
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' True when no department filter is set (Nothing or empty) or a split is in one of its
+    ''' departments.
+    ''' </summary>
+    Private Shared Function GotSplitInDepartmentFilter(ByVal splits As clRoster.clSplits, ByVal DepartmentFilter As List(Of String)) As Boolean
+        If DepartmentFilter Is Nothing OrElse DepartmentFilter.Count = 0 Then Return True
+        For Each split As clRoster.clSplit In splits
+            If DepartmentFilter.Contains(split.Department) Then Return True
+        Next
+        Return False
+    End Function
+
+    Private Function GotSplitInDepartmentFilterAPI2(ByVal splits As ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Split), ByVal DepartmentFilter As List(Of String)) As Boolean
+        Return FilterTimesheets(splits, DepartmentFilter)
+    End Function
+
+    ''' <summary>True when the filter is empty or a paid split is in its department.</summary>
+    Private Shared Function GotPaidSplitInDepartmentFilter(ByVal splits As List(Of clSubmitted.clPaidSplit), ByVal DepartmentFilter As String) As Boolean
+        If DepartmentFilter = "" Then Return True
+        For Each split As clSubmitted.clPaidSplit In splits
+            If split.Department = DepartmentFilter Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Where an automatic break begins: the middle of the shift, rounded to the site's
+    ''' auto-adjust period (unrounded when the site sets none).
+    ''' </summary>
+    Private Function GetBreakEndTime(ByVal sts As clSiteSettings, ByVal time As clTime) As clTime
+        If sts.AutoAdjustMinutes <= 0 Then Return time
+        Return GetFullPeriod(sts, time)
+    End Function
+
+    Private Shared Function SubtractMinutes(ByVal time As clTime, ByVal minutes As Integer) As clTime
+        Return time - minutes
+    End Function
+
+    Private Shared Function AddMinutes(ByVal time As clTime, ByVal minutes As Integer) As clTime
+        Return time + minutes
+    End Function
 End Class
 End Namespace

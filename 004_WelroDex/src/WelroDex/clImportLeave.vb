@@ -241,5 +241,9 @@ Public Class clImportLeave
         End If
     End Function
 
+    ''' <summary>True when the text has a value (is neither Nothing nor empty).</summary>
+    Private Shared Function nullChecker(ByVal text As String) As Boolean
+        Return Not String.IsNullOrEmpty(text)
+    End Function
 End Class
 End Namespace

@@ -21,6 +21,18 @@ Namespace WelroDex
 Public Class clPubHols
         Inherits List(Of Entry)
 
+        ''' <summary>Sorts the holidays by date, oldest or newest first.</summary>
+        Public Sub SortByDate(ByVal OldestFirst As Boolean)
+            Sort(OldestFirst)
+        End Sub
+
+        ''' <summary>The site's business hours, which bound the holiday parts carried across midnight.</summary>
+        Private Shared ReadOnly Property BusinessHours As clGarviDexSettings.clBusHours
+            Get
+                Return _comodFiles.GarviDex.BusinessHours
+            End Get
+        End Property
+
         Public Overloads Sub Sort(ByVal OldestFirst As Boolean)
 
             Me.Sort(New RowSorter(OldestFirst))

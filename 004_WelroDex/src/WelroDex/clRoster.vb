@@ -524,6 +524,20 @@ Namespace WelroDex
         Public rawDeptNotes As List(Of clRoster.clDeptNotes)
         Public rawChildCount As List(Of clChildCount)
         Public Published As Boolean
+        ''' <summary>The day's notes for one department ("" for the whole day's notes).</summary>
+        Public ReadOnly Property Item(ByVal Department As String) As String
+            Get
+                Return DeptNotes(Department)
+            End Get
+        End Property
+
+        ''' <summary>The day's notes of the listed departments, one per line.</summary>
+        Public ReadOnly Property Item(ByVal Departments As List(Of String)) As String
+            Get
+                Return DeptNotes(Departments)
+            End Get
+        End Property
+
         ''' <summary>
         ''' A missing list or missing department reads as "". The entry stored under "" holds the
         ''' whole day's notes used when notes are not separated by department. The setter updates
@@ -1241,6 +1255,11 @@ Namespace WelroDex
         End Class
     End Class
     <Serializable()> Public Class clRow
+        ''' <summary>Orders a cloud roster shift's splits by start time.</summary>
+        Public Shared Function CompareSplit(ByVal x As ObsaTo.Core.Roster.Split, ByVal y As ObsaTo.Core.Roster.Split) As Integer
+            Return Date.Compare(x.StartTime, y.StartTime)
+        End Function
+
         Public rawAPI_ID As Integer
         Public StaffCode As String
         Public EndOfShiftType As enmSplitEnds

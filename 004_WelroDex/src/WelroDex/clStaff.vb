@@ -1230,5 +1230,29 @@ Namespace WelroDex
         Public Amount As Single
     End Class
 
+    ''' <summary>
+    ''' A staff member's place in a pay group: their entry, and the group of the pay group their
+    ''' PayGroup names (Nothing when the code or the group is not found).
+    ''' </summary>
+    Public Class PayGroupInfo
+        Public Entry As Entry
+        Public GroupIndex As Integer = -1
+        Public Group As clGroups.clGroup
+    End Class
+
+    ''' <summary>
+    ''' Finds the staff member by code, terminated staff included, and the group of payUse that
+    ''' their PayGroup names.
+    ''' </summary>
+    Public Function GetPayGroupInfo(ByVal StaffCode As String, ByVal payUse As clGroups.clPayGroup) As PayGroupInfo
+        Dim info As New PayGroupInfo
+        Dim staffIndex As Integer = IndexOf(StaffCode, True)
+        If staffIndex = -1 Then Return info
+        info.Entry = Me(staffIndex)
+        If payUse Is Nothing Then Return info
+        info.GroupIndex = payUse.IndexOfGroup(info.Entry.PayGroup)
+        If info.GroupIndex <> -1 Then info.Group = payUse.Groups(info.GroupIndex)
+        Return info
+    End Function
 End Class
 End Namespace

@@ -211,7 +211,7 @@ Partial Public Class clSubmitted
             Get
                 Dim totalMins As Integer = 0
                 For dayIndex As Integer = 0 To 13
-                    totalMins += Days(dayIndex).TotalPaidMinutes
+                    totalMins += Days(dayIndex).TotalMinutesInclRoles
                 Next
                 Return totalMins
             End Get

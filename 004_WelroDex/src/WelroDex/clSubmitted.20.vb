@@ -75,6 +75,13 @@ Partial Public Class clSubmitted
             End Get
         End Property
 
+        ''' <summary>The row's minutes in one column over the fortnight, every department.</summary>
+        Public ReadOnly Property TotalColumnMinutes(ColumnIndex As Integer) As Single
+            Get
+                Return TotalColumnMinutes(ColumnIndex, "")
+            End Get
+        End Property
+
         Public ReadOnly Property TotalColumnMinutes(ColumnIndex As Integer, Department As String, Optional DayIndex As Integer = -1) As Single
             Get
                 Dim mTotalColumnMinutes As Single = 0

@@ -396,7 +396,7 @@ Partial Public Class clSubmitted
         LastIndex = Me.PaidSplits.Count - 1
         Index = 0
         While Index <= LastIndex
-          TotalMinutesInclRoles += Me.PaidSplits(Index).MinutesInclRoles
+          TotalMinutesInclRoles += Me.PaidSplits(Index).TotalMinutesInclRoles
           Index += 1
         End While
       End Get

@@ -131,10 +131,17 @@ Partial Public Class clSubmitted
             If (Department = "" OrElse (PaidSplits(i).Department = Department)) Then
                ' The item at ColIndex must be a clTSCol, or CType throws InvalidCastException.
                ' ColIndex must be valid for every split that passes the filter.
-               GetSplitColumnMinutes += CType(PaidSplits(i)(ColIndex), clTSCol).rawGetMinutes()
+               GetSplitColumnMinutes += CType(PaidSplits(i).SplitColumnMinutes(ColIndex), clTSCol).rawGetMinutes()
             End If
             i = (i + 1)
          Loop
+      End Function
+
+      ''' <summary>
+      ''' The day's minutes in one column over every department.
+      ''' </summary>
+      Public Function GetSplitColumnMinutes(ColIndex As Integer) As Single
+         Return GetSplitColumnMinutes(ColIndex, "")
       End Function
 
       ''' <summary>
@@ -230,7 +237,7 @@ Partial Public Class clSubmitted
             Do While (wantedRow <= endingrow)
                ' This sums every split with no department filter, and each indexed item must be a
                ' clTSCol.
-               SplitColumnMinutes += CType(PaidSplits(wantedRow)(ColIndex), clTSCol).rawGetMinutes()
+               SplitColumnMinutes += CType(PaidSplits(wantedRow).SplitColumnMinutes(ColIndex), clTSCol).rawGetMinutes()
                wantedRow = (wantedRow + 1)
             Loop
          End Get

@@ -100,7 +100,7 @@ Partial Public Class clSubmitted
                 If SiteSettings.PromptForDeptAtClockon OrElse SiteSettings.PromptForRoleAtClockon Then
                     ' Roster roles and departments are taken from the clock files only when an
                     ' end-of-day action is configured.
-                    If SiteSettings.EndOfDayActions <> enmEndOfDayActions.NONE Then
+                    If SiteSettings.EndOfDayActions <> clSiteSettings.enUMEndofDayActionsFromClockon.NO_ACTION Then
                         SetRolesandDeptsinRosterFromClockFiles(DayIndex, tmpRoster, InsertTimes, InsertTimesWeek2)
                     End If
                 End If

@@ -251,5 +251,106 @@ Partial Public Class clSubmitted
     Friend Shared Function IndexOfSite(ByVal sites As Object, ByVal siteName As Object) As Integer
         Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
     End Function
+
+    ''' <summary>Money with two decimal places, as the split's description shows it.</summary>
+    Friend Const gc2FigureCurrency As String = "0.00"
+
+    ''' <summary>
+    ''' The hourly rate a pay column pays the staff member at: the column's fixed rate when it
+    ''' has one (GetFixedRate gives -1 when not), else the staff member's base rate at the date.
+    ''' </summary>
+    Friend Shared Function ResolveBaseRate(ByVal column As clGroups.clColumn, ByVal siteCustomisedAward As ObsaTo.Core.CustomisedAward, ByVal staffEntry As clStaff.Entry, ByVal atDate As Date, ByVal regardlessIfNonAdmin As Boolean) As Single
+        Dim fixedRate As Single = AwardUtilsv2_0.modAPIAwardv2_0.GetFixedRate(column, siteCustomisedAward)
+        If fixedRate <> -1 Then Return fixedRate
+        Return staffEntry.GetBaseHourlyRate(atDate, regardlessIfNonAdmin)
+    End Function
+
+    Friend Shared Function ResolveMultiplier(ByVal column As clGroups.clColumn, ByVal siteCustomisedAward As ObsaTo.Core.CustomisedAward) As Single
+        Return AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(column, siteCustomisedAward)
+    End Function
+
+    Friend Shared Function ResolveColumnMultiplier(ByVal column As clColumn, ByVal siteCustomisedAward As ObsaTo.Core.CustomisedAward) As Single
+        Return AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(column, siteCustomisedAward)
+    End Function
+
+    Friend Shared Function ResolveLoadedHourlyRate(ByVal baseRate As Single, ByVal multiplier As Single, ByVal casLoad As clGroups.clCasLoad, ByVal noCasLoad As Boolean) As Single
+        Return _comodMain.GetHourlyRateLoadedAndMultiplied(baseRate, multiplier, casLoad, noCasLoad)
+    End Function
+
+    Friend Shared Sub FillPaySpread(ByVal paySpread As clPaySpread, ByVal roster As clRoster, ByVal submitted As clSubmitted)
+        paySpread.Fill(roster, submitted)
+    End Sub
+
+    Friend Shared Function IsTerminatedBefore(ByVal staffEntry As clStaff.Entry, ByVal beforeDate As Date) As Boolean
+        Return staffEntry.WasTerminatedBefore(beforeDate)
+    End Function
+
+    Friend Shared Function IsStartingAfter(ByVal staffEntry As clStaff.Entry, ByVal afterDate As Date) As Boolean
+        Return staffEntry.WillStartAfter(afterDate)
+    End Function
+
+    Friend Shared Function PeriodContainsTime(ByVal period As clPeriod, ByVal time As clTime, ByVal includeBounds As Boolean) As Boolean
+        Return period.Contains(time, includeBounds)
+    End Function
+
+    Friend Shared Function IsTimeAtOrAfter(ByVal time As clTime, ByVal other As clTime) As Boolean
+        Return time >= other
+    End Function
+
+    Friend Shared Function IsTimeAtOrBefore(ByVal time As clTime, ByVal other As clTime) As Boolean
+        Return time <= other
+    End Function
+
+    Friend Shared Function IsTimeGreaterOrEqual(ByVal time As clTime, ByVal other As clTime) As Boolean
+        Return time >= other
+    End Function
+
+    Friend Shared Function IsTimeLessThan(ByVal time As clTime, ByVal other As clTime) As Boolean
+        Return time < other
+    End Function
+
+    Friend Shared Function RowHasPaidSplit(ByVal row As clRow) As Boolean
+        Return row.HasAtLeastOnePaidSplit()
+    End Function
+
+    Friend Shared Function RowUsesFixedHours(ByVal row As clRow, ByVal stfUse As clStaff, ByVal payUse As clGroups.clPayGroup) As Boolean
+        Return row.UsesFixedHours(stfUse, payUse)
+    End Function
+
+    Friend Shared Function CountColumns(ByVal columns As Object) As Integer
+        Return DirectCast(columns, System.Collections.ICollection).Count
+    End Function
+
+    Friend Shared Sub RowFixDepartments(ByVal row As clRow, ByVal stfUse As clStaff)
+        row.FixInvalidDepartments(stfUse)
+    End Sub
+
+    ''' <summary>The staff member's group in the pay group; Nothing when there is none.</summary>
+    Friend Shared Function GetPayGroupByCode(ByVal stfUse As clStaff, ByVal staffCode As String, ByVal payUse As clGroups.clPayGroup) As clGroups.clGroup
+        Return stfUse.GetPayGroupInfo(staffCode, payUse).Group
+    End Function
+
+    ''' <summary>
+    ''' The part of Span that falls inside Window; an empty period (0 minutes) when they do not
+    ''' overlap.
+    ''' </summary>
+    Friend Shared Function MarkOffRta(ByVal span As clPeriod, ByVal window As clPeriod) As clPeriod
+        Dim startMinutes As Integer = Math.Max(span.StartTime.MinutesSinceMidnight, window.StartTime.MinutesSinceMidnight)
+        Dim endMinutes As Integer = Math.Min(span.EndTime.MinutesSinceMidnight, window.EndTime.MinutesSinceMidnight)
+        If endMinutes < startMinutes Then endMinutes = startMinutes
+        Return New clPeriod(New clTime(startMinutes), New clTime(endMinutes))
+    End Function
+
+    Friend Shared Function GetMinutesBeforeTime(ByVal span As clPeriod, ByVal time As clTime) As Integer
+        Return span.MinutesBefore(time)
+    End Function
+
+    Friend Shared Function GetMinutesAfterTime(ByVal span As clPeriod, ByVal time As clTime) As Integer
+        Return span.MinutesAfter(time)
+    End Function
+
+    Friend Shared Function GetPeriodOverlapMinutes(ByVal span As clPeriod, ByVal period As clPeriod) As Integer
+        Return span.OverlapMinutes(period)
+    End Function
 End Class
 End Namespace

@@ -9,6 +9,17 @@ Public Class clsSportalAPI
 
     End Sub
 
+    ''' <summary>Whether the calls of this client are to be logged.</summary>
+    Public ReadOnly GenerateLoggedMessages As Boolean
+
+    ''' <summary>
+    ''' A client over SSL that waits ConnectionTimeOut milliseconds for each reply.
+    ''' </summary>
+    Sub New(OverRideHost As String, GenerateLoggedMessages As Boolean, ConnectionTimeOut As Integer, Optional UseSSL As Boolean = True)
+        MyBase.New(OverRideHost, UseSSL, ConnectionTimeOut)
+        Me.GenerateLoggedMessages = GenerateLoggedMessages
+    End Sub
+
 #Region "Leave Codes"
     ''' <summary>
     ''' Sends one leave code record to the portal, or returns its request URL unsent when BatchThis

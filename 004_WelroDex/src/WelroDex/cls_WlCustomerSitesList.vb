@@ -52,6 +52,16 @@ Public Class cls_WlCustomerSitesList : Inherits cls_v2_WlCustomerSitesList
         Return CDate(result)
     End Function
 
+    ''' <summary>Reads the record of one customer site by its code; False when there is none.</summary>
+    Public Function ReadCustomerSite(ByVal SiteCode As String) As Boolean
+        Return DoRead(SiteCode)
+    End Function
+
+    ''' <summary>
+    ''' The date-only form the first timesheet date is written in and read back from; ISO order,
+    ''' so CDate reads it back the same under any regional setting.
+    ''' </summary>
+    Private Const DefaultFormatDate As String = "yyyy-MM-dd"
     Public Class cls_LateClockSettings
         Public CheckClockIn As Boolean
         Public ClockInMinutesDiff As Integer

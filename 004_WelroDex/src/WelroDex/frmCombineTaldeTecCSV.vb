@@ -10,6 +10,14 @@ Public Class frmCombineTaldeTecCSV
         Me.InitializeComponent()
 
     End Sub
+
+    ''' <summary>
+    ''' Opens on the folder of clock-on files to combine; it is read when the form loads.
+    ''' </summary>
+    Public Sub New(ByVal FolderPath As String)
+        Me.New()
+        Me.FolderPath = FolderPath
+    End Sub
     Public Sub DoInit()
         If Not ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then
             Loadfiles()

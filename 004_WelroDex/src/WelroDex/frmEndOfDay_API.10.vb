@@ -76,7 +76,7 @@ Partial Public Class frmEndOfDay_API
 
             For iClock = 0 To iClockCount
 
-                X = _rosterStrips(iStrip).Left + GetStripTimeX(_rosterStrips(iStrip), clocks(iClock).Time)
+                X = _rosterStrips(iStrip).Left + _rosterStrips(iStrip).GetTimeX(clocks(iClock).Time)
 
                 ' IsAdded is tested before IsClockIn, so an added clock-in takes the added style.
                 ' Its line is blue, but its text uses the manual-clock colour.
@@ -124,7 +124,7 @@ Partial Public Class frmEndOfDay_API
 
                 If Not _comodFiles.LocOpts.Time.HideRoleDept Then
 
-                    If IsFeatureEnabled() Then
+                    If Global.ClockOn.Rules.ClockOnHelpers.IsRolePromptEnabled() Then
 
                         ' With the prompt-at-clock-out option on, only odd-index clocks that have
                         ' a role get the role line (indexes 1, 3, 5...). With it off, every
@@ -133,7 +133,7 @@ Partial Public Class frmEndOfDay_API
                             sTextSecondLine = StringTable.StringTable.GetMessageText(4832) & clocks(iClock).ClockedIntoRole
                         End If
 
-                    ElseIf IsLicenceValid() Then
+                    ElseIf Global.ClockOn.Rules.ClockOnHelpers.IsDeptPromptEnabled() Then
 
                         If (Not String.IsNullOrEmpty(clocks(iClock).Department) AndAlso _comodFiles.GarviDex.Custom.PromptAtClockOutForRoleOrDept AndAlso iClock Mod 2 <> 0) OrElse (Not _comodFiles.GarviDex.Custom.PromptAtClockOutForRoleOrDept AndAlso iClock Mod 2 = 0) Then
 

@@ -140,7 +140,7 @@ Partial Public Class frmEndOfDay_API
 
                     Else
 
-                        dayIndex = ConvertToMondayBasedIndex(_comodFiles.GarviDex.StartingWeekDayIndex, _currentDayIndex)
+                        dayIndex = _comodMain.ConvertDayIndexToMondayBasedDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, _currentDayIndex)
 
                         ' -1 means the day could not be mapped, so no day minimum applies.
                         If dayIndex <> -1 Then
@@ -411,7 +411,7 @@ Partial Public Class frmEndOfDay_API
         If GetShowAllStaffRadio(Me).Checked Then
             ' Staff terminated before the timesheet start are hidden. The department filter
             ' applies only when EndOfDayByDepartment is set.
-            If Not WasEntryTerminatedBefore(staffEntry, mtTimesheetStartDate) Then
+            If Not staffEntry.WasTerminatedBefore(mtTimesheetStartDate) Then
                 If Not _comodFiles.GarviDex.EndOfDayByDepartment Then
                     Return True
                 End If

@@ -40,7 +40,7 @@ Partial Public Class frmEndOfDay_API
         lDepartmentClocks = New List(Of clClockTimes.clClock)
 
         'Collect the clock times of the staff member for the current day
-        iEntryIndex = GetEntryIndex(oClockTimes.Days(_currentDayIndex).Entries, sStaffCode)
+        iEntryIndex = oClockTimes.Days(_currentDayIndex).Entries.IndexOf(sStaffCode)
         If iEntryIndex <> -1 Then
             oEntry = oClockTimes.Days(_currentDayIndex).Entries(iEntryIndex)
             For iClock = 0 To oEntry.ClockTimes.Count - 1
@@ -89,7 +89,7 @@ Partial Public Class frmEndOfDay_API
 
         ' This match shows the staff member under any option, but only when bShowStaff is still
         ' True.
-        If iStaffIndex <> -1 AndAlso bShowStaff AndAlso IsStringPairMatch(Cloud.Session.modSession.Username, Global.App.RosterHelpers.CurrentStaff(iStaffIndex).Code) Then
+        If iStaffIndex <> -1 AndAlso bShowStaff AndAlso RosterRules2.StaffRosterHelpers.ShowsAlwaysOnEOD(Cloud.Session.modSession.Username, Global.App.RosterHelpers.CurrentStaff(iStaffIndex).Code) Then
             Return True
         End If
 
@@ -108,7 +108,7 @@ Partial Public Class frmEndOfDay_API
             ' The roster date is the timesheet start plus the fortnight day, for example a start
             ' date plus 9 days for day index 9.
             tRosterDate = mtTimesheetStartDate.AddDays(miDayIndexBase14)
-            iRosterShift = GetRosterDayIndex(_roster.Days(tRosterDate), sStaffCode)
+            iRosterShift = Global.Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(_roster.Days(tRosterDate), sStaffCode)
 
             ' Under the two pay-by-roster methods, clock times are checked against the tolerances;
             ' otherwise paid minutes are compared with rostered minutes.
@@ -131,7 +131,7 @@ Partial Public Class frmEndOfDay_API
             End If
 
             tDayDate = mtTimesheetStartDate.AddDays(miDayIndexBase14)
-            iDayShift = GetRosterDayIndex(_roster.Days(tDayDate), sStaffCode)
+            iDayShift = Global.Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(_roster.Days(tDayDate), sStaffCode)
             If iDayShift > -1 AndAlso RosterUtilsv2_0._Shift.modAPIShift.SplitsForDepartments(_roster.Days(tDayDate).Shifts(iDayShift), msDepartmentFilter) > 0 Then
                 Return True
             End If
@@ -288,7 +288,7 @@ Partial Public Class frmEndOfDay_API
             'Avoid more KeyEvents by setting e.handled = True
             e.Handled = True
 
-            Call StartVideoAssistant()
+            Call _comodMain.StartVideoAssist()
         End If
     End Sub
 

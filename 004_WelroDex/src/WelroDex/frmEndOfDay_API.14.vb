@@ -23,7 +23,7 @@ Partial Public Class frmEndOfDay_API
         ResetScroll()
         UpdateSelectedStaffIndex()
 
-        RefreshMe(Not IsValidText(Cloud.Session.modSession.Username))
+        RefreshMe(Not RosterSerialisation.RosterBridge.IsSupported(Cloud.Session.modSession.Username))
     End Sub
 
     Private Sub HandleHideNoPay(sender As Object, e As EventArgs) Handles radHideNoPay.CheckedChanged
@@ -33,11 +33,11 @@ Partial Public Class frmEndOfDay_API
         ReadLocOpts(Me, "", "")
         LocOpts.Time.LastSelectedEndOfDayOption = enmEndOfDayOpts.HIDE_NO_PAY
 
-        SaveFormLocation(Me)
+        _comodSerialise.WriteLocOpts(Me)
         ResetScroll()
         UpdateSelectedStaffIndex()
 
-        RefreshMe(Not IsValidText(Cloud.Session.modSession.Username))
+        RefreshMe(Not RosterSerialisation.RosterBridge.IsSupported(Cloud.Session.modSession.Username))
     End Sub
 
     Private Sub HandleShowAll(sender As Object, e As EventArgs)
@@ -47,7 +47,7 @@ Partial Public Class frmEndOfDay_API
         ReadLocOpts(Me, "", "")
         LocOpts.Time.LastSelectedEndOfDayOption = enmEndOfDayOpts.SHOW_ALL
 
-        SaveFormLocation(Me)
+        _comodSerialise.WriteLocOpts(Me)
         ResetScroll()
         UpdateSelectedStaffIndex()
 
@@ -65,7 +65,7 @@ Partial Public Class frmEndOfDay_API
 
         ' The reset day is the period start plus the displayed index. For example, index 3 is the
         ' fourth day of the period.
-        tDate = mTimesheetAPIv2_0.FirstDayOfPeriod.AddDays(miDayIndexBase14)
+        tDate = mTimesheetAPIv2_0.StartDate.AddDays(miDayIndexBase14)
 
         deptStrings = New List(Of String)
         For lngX As Integer = 0 To msDepartmentFilter.Count - 1
@@ -179,7 +179,7 @@ Partial Public Class frmEndOfDay_API
             For roleIndex As Integer = 0 To lastRoleIndex
                 ' A role is shown only when its hours, rounded the same way, equal the row total.
                 ' The first matching role wins.
-                If CSng(Math.Round(GetRoleMinutes3(collatedRow.Days(miDayIndexBase14), roles(roleIndex), False) / 60.0, 2)) = hours Then
+                If CSng(Math.Round(collatedRow.Days(miDayIndexBase14).RoleMinutes(roles(roleIndex), False) / 60.0, 2)) = hours Then
                     matchedRole = roles(roleIndex)
                     Exit For
                 End If

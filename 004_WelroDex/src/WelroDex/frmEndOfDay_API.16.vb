@@ -59,7 +59,7 @@ Partial Public Class frmEndOfDay_API
                     liShiftIndex = _costingTimesheet.Days(ldDate).Shifts.Count - 1
                 End If
 
-                lDayShiftIndex = GetShiftIndexInDay(mTimesheetAPIv2_0.Days(ldDate), lsStaffCode)
+                lDayShiftIndex = IndexOfShift(mTimesheetAPIv2_0.Days(ldDate), lsStaffCode)
                 If lDayShiftIndex <> -1 Then
                     ' The splits are rebuilt from clones of the main timesheet on every call. This
                     ' stops repeat calls from piling up duplicate splits, and costing changes stay
@@ -81,7 +81,7 @@ Partial Public Class frmEndOfDay_API
                                                         , mtTimesheetStartDate _
                                                         , chkCostPerShift.Checked _
                                                         , _workingTimesheet _
-                                                        , GetStaffEndOfDay(_currentRoster, lsStaffCode) _
+                                                        , CreateRosterFromTimesheet(_currentRoster, lsStaffCode) _
                                                         , _awardBase _
                                                         , Not IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate) _
                                                         , laAwardTransitionerAPI _
@@ -97,7 +97,7 @@ Partial Public Class frmEndOfDay_API
             ' indicators are still drawn.
             If Global.RosterRules2.StaffRosterHelpers.IsExcludedFromBudget(Username, lStaffListItemAPI, False) = False Then
                 If liShiftIndex <> -1 Then
-                    ldShiftCost = TotalWage(_costingTimesheet.Days(ldDate).Shifts(liShiftIndex), msDepartmentFilter, _costingTimesheet.PayGroups.Columns, laAwardTransitionerAPI, True)
+                    ldShiftCost = TimesheetUtilsv2_0._Shift.modAPIShift.TotalWage(_costingTimesheet.Days(ldDate).Shifts(liShiftIndex), msDepartmentFilter, _costingTimesheet.PayGroups.Columns, laAwardTransitionerAPI, True)
                 End If
             End If
         End If
@@ -117,6 +117,44 @@ Partial Public Class frmEndOfDay_API
             ApplyRowIndicators(liLine)
         End If
     End Sub
+
+    ''' <summary>
+    ''' Fills ret with the day's timesheet shifts for every confirmed day, so the award spreads
+    ''' fixed hours over what was worked rather than what was rostered. Unconfirmed days keep the
+    ''' roster's shifts. An empty staff code copies every staff member's shifts. The day being
+    ''' shown is then marked confirmed.
+    ''' </summary>
+    Private Function CreateRosterFromTimesheet(ByVal ret As Roster, Optional ByVal sStaffCode As String = "") As Roster
+        ' A fortnightly timesheet covers days 0 to 13, otherwise days 0 to 6.
+        Dim iMaxDayNumber As Integer = If(IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), 13, 6)
+        For dayNumber As Integer = 0 To iMaxDayNumber
+            Dim tDate As Date = mtTimesheetStartDate.AddDays(dayNumber)
+            mTimesheetAPIv2_0.Days(tDate).IsConfirmed = DayIsConfirmed(dayNumber)
+            If mTimesheetAPIv2_0.Days(tDate).IsConfirmed Then
+                ret.Days(tDate).Shifts = New APIIDList(Of Roster.Shift)
+                For shiftNumber As Integer = 0 To mTimesheetAPIv2_0.Days(tDate).Shifts.Count - 1
+                    Dim ts As Timesheet.Shift = mTimesheetAPIv2_0.Days(tDate).Shifts(shiftNumber)
+                    If sStaffCode <> "" AndAlso sStaffCode <> ts.StaffCode Then Continue For
+
+                    ' One roster split is made for each merged timesheet split.
+                    Dim splitsFromTimesheet As List(Of Timesheet.Split) = TimesheetUtilsv2_0._Shift.modAPIShift.GetMergedSplits(ts, mTimesheetAPIv2_0.PayGroups.Columns)
+                    Dim newRosterShift As New Roster.Shift
+                    newRosterShift.StaffCode = ts.StaffCode
+                    For Each splitFromTimesheet As Timesheet.Split In splitsFromTimesheet
+                        Dim newRosterSplit As New Roster.Split
+                        newRosterSplit.StartTime = splitFromTimesheet.StartTime
+                        newRosterSplit.EndTime = splitFromTimesheet.EndTime
+                        newRosterSplit.Role = splitFromTimesheet.Role
+                        newRosterSplit.Department = splitFromTimesheet.Department
+                        newRosterShift.Splits.Add(newRosterSplit)
+                    Next
+                    ret.Days.Item(tDate).Shifts.Add(newRosterShift)
+                Next
+            End If
+        Next
+        mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).IsConfirmed = True
+        Return ret
+    End Function
 
     Private Sub ApplyRowIndicators(ByVal liLine As Integer)
 
@@ -141,13 +179,13 @@ Partial Public Class frmEndOfDay_API
         ' the visible count get no shift, so their strip is only cleared.
         If miDayIndexBase14 <= IIf(IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), 13, 6) Then
             If miTopVisibleLine + liLine < _visibleLineCount Then
-                lDayShiftIndex = GetShiftIndexInDay(_costingTimesheet.Days(ldDate), CStr(HeaderLabels(liLine).Tag))
+                lDayShiftIndex = IndexOfShift(_costingTimesheet.Days(ldDate), CStr(HeaderLabels(liLine).Tag))
             End If
         End If
 
         ' Clearing happens before the early exit so stale indicators are removed even when no
         ' shift is found.
-        ClearRosterIndicators(_rosterStrips(liLine))
+        _rosterStrips(liLine).ClearIndicators()
 
         If lDayShiftIndex = -1 Then Exit Sub
 

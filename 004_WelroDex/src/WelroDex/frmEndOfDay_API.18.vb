@@ -21,7 +21,7 @@ Partial Public Class frmEndOfDay_API
         CreateHeaderLabel(CStr(GetObjectByIndex(236392)), ContentAlignment.MiddleCenter, 120 + StripWidth + 15, 40, False)
         _isRefreshing = True
 
-        If IsLeaveBookingEnabled() Then
+        If _comodMain.gLeaveBookingEnabled() Then
             _comodMain.LoadLeaveDates(App.RosterHelpers.CurrentStaff, Me, _selectedDate.Year.ToString(), False, True)
             populateLeave()
         End If
@@ -58,15 +58,15 @@ Partial Public Class frmEndOfDay_API
                 Dim clockedIn As Boolean = False
                 ' Once initialised, the edited clock times are checked rather than the defaults.
                 If _isInitialized Then
-                    clockedIn = IsClockedIn2(_clockTimes.Days(_currentDayIndex), _comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(staffIndex).Code)
+                    clockedIn = _clockTimes.Days(_currentDayIndex).IsClockedIn(_comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(staffIndex).Code)
                 Else
-                    clockedIn = IsClockedIn2(_defaultClockTimes.Days(_currentDayIndex), _comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(staffIndex).Code)
+                    clockedIn = _defaultClockTimes.Days(_currentDayIndex).IsClockedIn(_comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(staffIndex).Code)
                 End If
                 If clockedIn Then
                     ' DefaultButton2 makes Cancel the default choice. Cancel runs the pending
                     ' update and closes the form, skipping the rest of the refresh.
                     If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(624676)), MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then
-                        RunPendingUpdate()
+                        StartupHelpers.StartupTasks.RunStartupTask()
                         Me.Close()
                         Exit Sub
                     End If
@@ -86,7 +86,7 @@ Partial Public Class frmEndOfDay_API
             department = msDepartmentFilter(0)
         End If
         txtNotes.Text = mTimesheetAPIv2_0.Days(dayDate).DepartmentInfo(department).Notes.Replace(CStr(GetObjectByIndex(12150)), StringTable.StringTable.GetMessageText(4824))
-        SetNotesReadOnly(Me, False)
+        SetNotesReadonly(False)
 
         ' With several departments, the non-empty notes are combined, each prefixed with its
         ' department name. The box is made read-only because the text spans more than one
@@ -102,18 +102,18 @@ Partial Public Class frmEndOfDay_API
                 End If
             Next
             txtNotes.Text = notes
-            SetNotesReadOnly(Me, True)
+            SetNotesReadonly(True)
         End If
 
         ' Only a still-editable box is then locked by the confirmed state, so the combined view
         ' stays read-only.
         If Not txtNotes.ReadOnly Then
-            SetNotesReadOnly(Me, DayIsConfirmed)
+            SetNotesReadonly(DayIsConfirmed)
         End If
         AddHandler txtNotes.TextChanged, AddressOf MarkChanged
 
         modSportal.LoadSiteInfo(modSportal.SiteCodeForSportal(), Nothing)
-        _clockCache = modSportal.GetSportalDailyNotes(modSession.Username, "", _selectedDate.Date, _selectedDate.Date, True, IsMidnightIncludedInBusinessHours(_comodFiles.GarviDex))
+        _clockCache = modSportal.GetSportalDailyNotes(modSession.Username, "", _selectedDate.Date, _selectedDate.Date, True, _comodMain.BusinessHoursIncludeMidnight(_comodFiles.GarviDex))
         ' A missing result becomes an empty list, so later lookups need no null check.
         If _clockCache Is Nothing Then
             _clockCache = New SortedList(Of Date, SortedList(Of String, String))()
@@ -131,7 +131,7 @@ Partial Public Class frmEndOfDay_API
         If AppSettings.ControlHelpers.CaptureInProgress Then Exit Sub
 
         ' Cancelled is cleared only when the day is confirmed.
-        If ConfirmDay(False, IsValidText(modSession.Username), Nothing, Nothing) Then
+        If ConfirmDay(False, RosterSerialisation.RosterBridge.IsSupported(modSession.Username), Nothing, Nothing) Then
             Cancelled = False
             Me.Close()
         End If
@@ -140,7 +140,7 @@ Partial Public Class frmEndOfDay_API
     Public Sub populateLeave()
         Dim startDate As Date = _roster.StartDate
         Dim endDate As Date = _roster.EndDate
-        Dim leaveDates As clsLeaveDates = CType(GetLeaveDatesInRange(_comodMain.gLeaveDates, startDate, endDate), clsLeaveDates)
+        Dim leaveDates As clsLeaveDates = _comodMain.gLeaveDates.MakeFilteredListByDateRange(startDate, endDate)
         Call New clsLeaveHandler(_roster, leaveDates).PopulateLeave(Me, modEnums.enumRosterType.NORMAL_ROSTER, False)
     End Sub
 
@@ -182,6 +182,113 @@ Partial Public Class frmEndOfDay_API
             mbChanged = True
         Next
         grdSales.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Builds every control of row i: the shift strip, the clock strip above it, the name label,
+    ''' the hours label and the cost label. The five row arrays must already hold more than i
+    ''' slots. Rows are RowHeight + 22 + HeaderHeight pixels apart, as CalculateSalesPeriod counts
+    ''' them, and the clock strip takes the RowHeight pixels above the shift strip. Strip names end
+    ''' in "_i", which the strip handlers split to find the row.
+    ''' </summary>
+    Private Sub BuildRow(ByVal i As Integer, ByVal dayDate As Date)
+
+        ' Odd rows get the alternate shading.
+        Dim isAltRow As Boolean = (i Mod 2 = 1)
+        Dim businessHours As clGarviDexSettings.clBusHours = _comodFiles.GarviDex.BusinessHours
+        Dim rowTop As Integer = TopMargin + i * (RowHeight + 22 + HeaderHeight) + RowHeight
+
+        _rosterStrips(i) = New RosterStripAPIv2_0(isAltRow, GetType(ObsaTo.Core.Timesheet.Shift), dayDate, businessHours.Span, 6, businessHours.BlockLength, _comodFiles.LocOpts.MinShiftMinutes, 0,
+                                                  AllRoleNamesAPIv2_0(False, _payGroup, True, _currentDayIndex, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _currentDayIndex, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _currentDayIndex, False),
+                                                  modRolesDepts.AllDeptNames(), modRolesDepts.AllDeptTextColours(), modRolesDepts.AllDeptFillColours(), String.Empty, 60,
+                                                  Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftTextColour), Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftFillColour),
+                                                  Color.FromArgb(_comodFiles.Colours.Standard.ErrorShiftTextColour), Color.FromArgb(_comodFiles.Colours.Standard.ErrorShiftFillColour),
+                                                  False, False, False, False, AddressOf GetLastInsertShiftMinutes, AddressOf SetLastInsertShiftMinutes, False, "", _comodFiles.GarviDex.EndOfDayByDepartment, False, True)
+        ' The clock strip gets no department lists and no shift-ref callbacks.
+        ClockStrips(i) = New RosterStripAPIv2_0(isAltRow, GetType(ObsaTo.Core.ClockTimes.ClockTime), dayDate, businessHours.Span, 6, businessHours.BlockLength, _comodFiles.LocOpts.MinShiftMinutes, 0,
+                                                AllRoleNamesAPIv2_0(False, _payGroup, True, _currentDayIndex, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _currentDayIndex, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _currentDayIndex, False),
+                                                Nothing, Nothing, Nothing, String.Empty, 60, ActiveBackColour, ActiveForeColour, ActiveBackColour, ActiveForeColour,
+                                                False, False, False, False, Nothing, Nothing, False, "", False, False, True)
+        businessHours = Nothing
+
+        If AppSettings.ControlHelpers.CaptureInProgress Then
+            ClockStrips(i).SetReadOnlySplit(True, "")
+            ClockStrips(i).ShowMobileClockInfo = False
+        Else
+            ' Outside capture the clock strip stays on the form but is disabled.
+            ClockStrips(i).Enabled = False
+        End If
+        ClockStrips(i).ForceSmallFont = True
+
+        _rosterStrips(i).Name = "shift_" & CStr(i)
+        _rosterStrips(i).SetReadOnlySplit(IsReadOnly, ReadOnlyNote)
+        _rosterStrips(i).Parent = GetShiftControlParent()
+        _rosterStrips(i).SetBounds(120, rowTop, StripWidth, 22)
+        _rosterStrips(i).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+
+        ClockStrips(i).Name = "clock_" & CStr(i)
+        ClockStrips(i).Parent = GetShiftControlParent()
+        ' The clock strip fills the gap above the shift strip and overlaps its top by one pixel.
+        ClockStrips(i).SetBounds(120, rowTop - RowHeight + 1, StripWidth, Math.Max(RowHeight, 0) + 1)
+        ClockStrips(i).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+        ClockStrips(i).Visible = RowHeight > 0
+
+        AddHandler _rosterStrips(i).SelectionChanged, AddressOf RefreshRosterStrip
+        AddHandler _rosterStrips(i).ActionClicked, AddressOf ApplyPaidShiftTimes
+        AddHandler _rosterStrips(i).GetNewShiftRef, AddressOf LoadNewShiftRef
+        AddHandler _rosterStrips(i).ManualEntry, AddressOf EditStripShift
+
+        If AppSettings.ControlHelpers.CaptureInProgress Then
+            ' Dropping the facing borders lets the two strips read as one row.
+            _rosterStrips(i).NoTopBorder = True
+            ClockStrips(i).NoBottomBorder = True
+            ClockStrips(i).NoText = True
+            AddHandler ClockStrips(i).Refer_MouseDown, AddressOf StripMouseDown
+            AddHandler ClockStrips(i).Refer_MouseMove, AddressOf StripMouseUp
+            AddHandler ClockStrips(i).Refer_MouseUp, AddressOf StripMouseRelease
+        End If
+
+        HeaderLabels(i) = New Label
+        HeaderLabels(i).Name = "lblStaff_" & CStr(i)
+        HeaderLabels(i).Parent = GetShiftControlParent()
+        HeaderLabels(i).TextAlign = ContentAlignment.MiddleLeft
+        HeaderLabels(i).AutoEllipsis = True
+        HeaderLabels(i).SetBounds(4, rowTop, 106, 22)
+
+        ' The hours label moves up when the cost label is shown beneath it.
+        StatusLabels(i) = New Label
+        StatusLabels(i).Name = "lblHours_" & CStr(i)
+        StatusLabels(i).Parent = GetShiftControlParent()
+        StatusLabels(i).TextAlign = ContentAlignment.MiddleRight
+        StatusLabels(i).SetBounds(120 + StripWidth + 10, If(IsCompact, rowTop - 1, rowTop + 5), 50, 13)
+        StatusLabels(i).Anchor = AnchorStyles.Top Or AnchorStyles.Right
+        If IsCompact Then
+            StatusLabels(i).Font = New Font(StatusLabels(i).Font.Name, 7.0F, FontStyle.Regular)
+        End If
+        tipMain.SetToolTip(StatusLabels(i), "")
+
+        DetailLabels(i) = New Label
+        DetailLabels(i).Name = "lblCost_" & CStr(i)
+        DetailLabels(i).AutoSize = False
+        DetailLabels(i).Font = New Font(DetailLabels(i).Font.Name, 7.0F, FontStyle.Regular)
+        DetailLabels(i).SetBounds(120 + StripWidth + 10, rowTop + 9, 50, 13)
+        DetailLabels(i).TextAlign = ContentAlignment.MiddleRight
+        DetailLabels(i).Visible = IsCompact
+        DetailLabels(i).Parent = GetShiftControlParent()
+        DetailLabels(i).Anchor = AnchorStyles.Top Or AnchorStyles.Right
+
+        ' Rebrand colours are applied with the rest of the rows by the rebrand pass.
+
+    End Sub
+
+    ''' <summary>
+    ''' The strip's GetNewShiftRef hands its shift over as Object; the new shift is made by
+    ''' LoadShiftFromStrip and handed back.
+    ''' </summary>
+    Private Sub LoadNewShiftRef(ByVal sender As Object, ByRef shiftRef As Object)
+        Dim newShift As Timesheet.Shift = Nothing
+        LoadShiftFromStrip(sender, newShift)
+        shiftRef = newShift
     End Sub
 End Class
 End Namespace

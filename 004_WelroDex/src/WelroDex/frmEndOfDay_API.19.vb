@@ -41,7 +41,7 @@ Partial Public Class frmEndOfDay_API
             ' Sales split by department are loaded elsewhere, and this returns before the single
             ' grid cell is touched.
             If _comodFiles.GarviDex.SeparateSalesByDepartment OrElse _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
-                If App.RosterHelpers.CurrentSales(_comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType) Then
+                If App.RosterHelpers.CurrentSales.SupportsSalesByDeptartment(_comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType) Then
                     LoadSalesbyDepartment()
                     Return
                 End If
@@ -50,7 +50,7 @@ Partial Public Class frmEndOfDay_API
             psGridSales = 0
             ' An empty or non-numeric cell counts as zero, so no prompt is shown.
             Try
-                psGridSales = CSng(dgvSales.Rows(0).Cells(0).Value)
+                psGridSales = CSng(grdSales.Rows(0).Cells(0).Value)
             Catch
             End Try
             ' The new figure starts equal to the grid figure. If the user answers No, the
@@ -64,7 +64,7 @@ Partial Public Class frmEndOfDay_API
                         If(_comodFiles.SiteSettings.UseSales, StringTable.StringTable.GetMessageText(191182), CStr(GetObjectByIndex(622112))) & _
                         StringTable.StringTable.GetMessageText(625044), _
                         CStr(GetObjectByIndex(143256)), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
-                    padNewSales = DirectCast(LoadSalesForInterface(App.RosterHelpers.CurrentSales, _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType, BaseDate.AddDays(_currentDayIndex), 0), Double())
+                    padNewSales = DirectCast(uctSales.LoadSalesForDay(App.RosterHelpers.CurrentSales, _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType, BaseDate.AddDays(_currentDayIndex), 0), Double())
                     If padNewSales IsNot Nothing Then
                         psSales = CSng(padNewSales(0))
                     Else
@@ -72,7 +72,7 @@ Partial Public Class frmEndOfDay_API
                     End If
                 End If
             Else
-                padSales = DirectCast(LoadSalesForInterface(App.RosterHelpers.CurrentSales, _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType, BaseDate.AddDays(_currentDayIndex), 0), Double())
+                padSales = DirectCast(uctSales.LoadSalesForDay(App.RosterHelpers.CurrentSales, _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType, BaseDate.AddDays(_currentDayIndex), 0), Double())
                 If padSales IsNot Nothing Then
                     psSales = CSng(padSales(0))
                 Else
@@ -83,10 +83,10 @@ Partial Public Class frmEndOfDay_API
             ' Both figures are rounded to 4 places so Single precision noise does not mark the
             ' form changed. For example, 1234.5 against 1234.50001 is equal.
             If Math.Round(psSales, 4) <> Math.Round(psGridSales, 4) Then
-                dgvSales.Rows(0).Cells(0).Value = Math.Round(psSales, 4)
+                grdSales.Rows(0).Cells(0).Value = Math.Round(psSales, 4)
                 mbChanged = True
             End If
-            dgvSales.Refresh()
+            grdSales.Refresh()
 
         Catch ex As Exception
             ' A failure shows a message and then tries to send the details by email. Any email

@@ -315,7 +315,7 @@ Partial Public Class frmEndOfDay_API
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub OnFormLoad2(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If IsInDesignMode(Me) = False Then
+        If frmNewLookImportDepartmentsAndRoles.IsInDesignMode(Me) = False Then
             Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
             ' This is the non-capture half of the rule in Initialise, so the roster is built only
             ' once.

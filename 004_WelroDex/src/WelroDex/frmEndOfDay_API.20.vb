@@ -54,7 +54,7 @@ Partial Public Class frmEndOfDay_API
       If poShift.Splits.Count > 0 Then
 
         ' sName must have an entry on the current day, because the index is used without a check.
-        iEmployeeIndex = GetEntryIndex(rClocks.Days(_currentDayIndex).Entries, sName)
+        iEmployeeIndex = rClocks.Days(_currentDayIndex).Entries.IndexOf(sName)
         dTempDate = mtTimesheetStartDate.AddDays(miDayIndexBase14)
 
         bFoundSplit = False
@@ -283,7 +283,7 @@ Partial Public Class frmEndOfDay_API
     ' The options are reloaded, the sort order is set, and then they are saved, in that order.
     ReadLocOpts(Me, "", "")
     LocOpts.Time.TimeSortingOption = TimeSortOrder
-    SaveFormLocation(Me)
+    _comodSerialise.WriteLocOpts(Me)
 
     If Not AppSettings.ControlHelpers.CaptureInProgress Then
       ' The handler is detached so that resetting the index does not run this method again.
@@ -304,8 +304,8 @@ Partial Public Class frmEndOfDay_API
   Private Sub OnFormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
     StaffNameFilter = CStr(GetTextBoxText(GetSearchTextBox(Me)))
     ResetScroll()
-    RefreshMe(Not IsValidText(Cloud.Session.modSession.Username))
-    LoadEndOfDay()
+    RefreshMe(Not RosterSerialisation.RosterBridge.IsSupported(Cloud.Session.modSession.Username))
+    StartupHelpers.StartupTasks.RunStartupTask()
   End Sub
 
 

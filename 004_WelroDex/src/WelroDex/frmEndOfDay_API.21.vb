@@ -24,7 +24,7 @@ Partial Public Class frmEndOfDay_API
             'Check that the selected data has changes that need to be saved
             If mbChanged Then
                 If ShowMessageBox(Me, GetObjectByIndex(625482), GetObjectByIndex(625590), MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                    If Not ConfirmDay(False, IsValidText(modSession.Username), Nothing, Nothing) Then
+                    If Not ConfirmDay(False, RosterSerialisation.RosterBridge.IsSupported(modSession.Username), Nothing, Nothing) Then
                         Exit Sub
                     End If
                 End If
@@ -55,7 +55,7 @@ Partial Public Class frmEndOfDay_API
             'Check that the selected data has changes that need to be saved
             If mbChanged Then
                 If ShowMessageBox(Me, GetObjectByIndex(625482), GetObjectByIndex(625590), MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                    If Not ConfirmDay(False, IsValidText(modSession.Username), Nothing, Nothing) Then
+                    If Not ConfirmDay(False, RosterSerialisation.RosterBridge.IsSupported(modSession.Username), Nothing, Nothing) Then
                         Exit Sub
                     End If
                 End If
@@ -77,7 +77,7 @@ Partial Public Class frmEndOfDay_API
         mbChanged = True
 
         ' Wage and sales figures are recalculated after every cell edit, not just on save.
-        RunWageSalesCalculation(Me)
+        CalcWageSalesPcnt()
     End Sub
 
     Private Sub OnComboSelectionChanged(sender As Object, e As EventArgs)
@@ -103,44 +103,44 @@ Partial Public Class frmEndOfDay_API
             End If
         End If
 
-        CanAccessForm(Me, CStr(CmbSender.SelectedItem), _access)
-        RunPendingUpdate()
+        App.RosterHelpers.CheckUserSiteAccess(Me, CStr(CmbSender.SelectedItem), _access)
+        StartupHelpers.StartupTasks.RunStartupTask()
 
         If IsDateBeforeLimit(mtTimesheetStartDate.AddDays(miDayIndexBase14)) Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(625618), MsgBoxStyle.OkOnly, Nothing)
             ' The handler is removed before the selection is put back, so that restoring the site
             ' does not run this handler again. It is re-attached after the access check.
             RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
-            DirectCast(GetFirstComboBox(Me), ComboBox).SelectedItem = sSite
+            ComboBox1.SelectedItem = sSite
             App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
-            AddHandler DirectCast(GetFirstComboBox(Me), ComboBox).SelectedIndexChanged, AddressOf OnComboSelectionChanged
+            AddHandler ComboBox1.SelectedIndexChanged, AddressOf OnComboSelectionChanged
             Exit Sub
         End If
 
         If IsInEditableWindow(mtTimesheetStartDate.AddDays(miDayIndexBase14)) Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(625816)), MsgBoxStyle.OkOnly, Nothing)
-            RemoveSelectedIndexChangedHandler(GetFirstComboBox(Me), New EventHandler(AddressOf OnComboSelectionChanged))
+            RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
             SetSelectedComboItem(ComboBox1, sSite)
-            CanAccessForm(Me, sSite, _access)
+            App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
             AddHandler ComboBox1.SelectedIndexChanged, AddressOf OnComboSelectionChanged
             Exit Sub
         End If
 
         If _comodFiles.GarviDex.EndOfDayByDepartment OrElse bEndOfDayByDept Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(626018)), MsgBoxStyle.OkOnly, Nothing)
-            RemoveSelectedIndexChangedHandler(GetFirstComboBox(Me), New EventHandler(AddressOf OnComboSelectionChanged))
-            DirectCast(GetFirstComboBox(Me), ComboBox).SelectedItem = sSite
-            CanAccessForm(Me, sSite, _access)
-            AddSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
+            RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
+            ComboBox1.SelectedItem = sSite
+            App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
+            AddHandler ComboBox1.SelectedIndexChanged, New EventHandler(AddressOf OnComboSelectionChanged)
             Exit Sub
         End If
 
         If _comodFiles.LocOpts.Time.Submitting.Method = 0 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(626178)), MsgBoxStyle.OkOnly, Nothing)
             RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
-            SetSelectedComboItem(GetFirstComboBox(Me), sSite)
-            CanAccessForm(Me, sSite, _access)
-            AddHandler DirectCast(GetFirstComboBox(Me), ComboBox).SelectedIndexChanged, AddressOf OnComboSelectionChanged
+            SetSelectedComboItem(ComboBox1, sSite)
+            App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
+            AddHandler ComboBox1.SelectedIndexChanged, AddressOf OnComboSelectionChanged
             Exit Sub
         End If
 
@@ -152,11 +152,11 @@ Partial Public Class frmEndOfDay_API
             retReloadStartDate = _selectedDate
             Cancelled = False
             CloseForm(Me)
-            RefreshRosterView()
+            StartupHelpers.StartupTasks.RunStartupTask()
         Else
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(626324), MsgBoxStyle.OkOnly, Nothing)
-            RemoveSelectedIndexChangedHandler(GetFirstComboBox(Me), New EventHandler(AddressOf OnComboSelectionChanged))
-            SetSelectedComboItem(GetFirstComboBox(Me), sSite)
+            RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
+            SetSelectedComboItem(ComboBox1, sSite)
             App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
             AddHandler ComboBox1.SelectedIndexChanged, AddressOf OnComboSelectionChanged
         End If
@@ -168,7 +168,7 @@ Partial Public Class frmEndOfDay_API
     Private Function IsDateBeforeLimit(tDate As Date) As Boolean
         Dim tFirstUnsubmitted As Date
 
-        tFirstUnsubmitted = ToDateValue2(ClockOn.Rules.ClockOnHelpers.GetFirstUnsubmittedTimesheetDate(Me, False))
+        tFirstUnsubmitted = CDate(ClockOn.Rules.ClockOnHelpers.GetFirstUnsubmittedTimesheetDate(Me, False))
         If tDate < tFirstUnsubmitted Then
             IsDateBeforeLimit = True
         Else
@@ -179,7 +179,7 @@ Partial Public Class frmEndOfDay_API
     Private Function IsInEditableWindow(tDate As Date) As Boolean
         Dim tFirstUnsubmitted As Date
 
-        tFirstUnsubmitted = ToDateValue2(ClockOn.Rules.ClockOnHelpers.GetFirstUnsubmittedTimesheetDate(Me, False))
+        tFirstUnsubmitted = CDate(ClockOn.Rules.ClockOnHelpers.GetFirstUnsubmittedTimesheetDate(Me, False))
         ' The cut-off is the first unsubmitted date plus 13 days for a fortnightly timesheet, else
         ' plus 6. For example, a first unsubmitted date of the 1st gives the 14th or the 7th. A
         ' positive CompareDates result against that cut-off returns True.
@@ -192,7 +192,7 @@ Partial Public Class frmEndOfDay_API
 
     Private Sub OnConfirmDayClicked(sender As Object, e As EventArgs)
         ' The form closes only when the confirm succeeds. retReloadForm is left unchanged here.
-        If Not ConfirmDay(True, IsValidText(modSession.Username), Nothing, Nothing) Then
+        If Not ConfirmDay(True, RosterSerialisation.RosterBridge.IsSupported(modSession.Username), Nothing, Nothing) Then
             Exit Sub
         End If
 
@@ -209,7 +209,7 @@ Partial Public Class frmEndOfDay_API
         Dim vertScrollBarWidth As Integer =
             If(senderComboBox.Items.Count > senderComboBox.MaxDropDownItems, GetVerticalScrollBarWidth(), 0)
         For Each s As Object In DirectCast(sender, ComboBox).Items
-            Dim sText As String = CStr(GetListItemText(senderComboBox, s))
+            Dim sText As String = senderComboBox.GetItemText(s)
             Dim textSize As SizeF = MeasureTextSize(g, sText, font)
             ' Adds 15 px padding. For example, text 120.4 wide gives CInt(135.4) = 135, plus a 17
             ' px scrollbar gives 152.
@@ -227,10 +227,10 @@ Partial Public Class frmEndOfDay_API
         iLeft = 0
         ' The bar is positioned only during capture. Otherwise this method does nothing.
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            iLeft = GetControlWidth2(GetShiftControlHost(Me)) - GetControlWidth2(GetMainScrollBar(Me))
+            iLeft = GetControlWidth2(GetShiftControlParent()) - GetControlWidth2(GetMainScrollBar(Me))
             ' Width is not in the BoundsSpecified flags, so the 0 passed for it is ignored. The
             ' bar sits against the host's right edge, below TopMargin.
-            SetControlBoundsSpecified(vscMain, iLeft, TopMargin, 0, GetControlHeight2(GetShiftControlHost(Me)) - TopMargin, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Height)
+            vscMain.SetBounds(iLeft, TopMargin, 0, GetControlHeight2(GetShiftControlParent()) - TopMargin, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Height)
         End If
     End Sub
 

@@ -165,7 +165,7 @@ Partial Public Class frmEndOfDay_API
 
         GetShiftControlParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
 
-        CType(ReadTimeStripParent(Me), Control).BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
+        GetTimeStripParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
 
         If HeaderLabels Is Nothing Then
             Exit Sub
@@ -220,7 +220,7 @@ Partial Public Class frmEndOfDay_API
             Exit Sub
         End If
 
-        Call SaveTimesheetSnapshot(GetParentForm(Me), mtTimesheetStartDate, Nothing, _secondaryTimesheet, mTimesheetAPIv2_0)
+        Call _comodMain.SaveSnapshotTimesheet(CType(GetParentForm(Me), Form), mtTimesheetStartDate, Nothing, _secondaryTimesheet, mTimesheetAPIv2_0)
 
     End Sub
 
@@ -235,7 +235,7 @@ Partial Public Class frmEndOfDay_API
 
     Public Sub Undo()
 
-        Dim sFilename As String = rstUndoRedo.PreviousSaveFile()
+        Dim sFilename As String = rstUndoRedo.PrevSaveFile()
         '7.0.2.-2 (2022/01/0)
 
         LoadTimesheetFile(sFilename)
@@ -282,7 +282,7 @@ Partial Public Class frmEndOfDay_API
         ' Nothing happens unless a capture is in progress and SetParentForm has set a parent.
         If AppSettings.ControlHelpers.CaptureInProgress = True Then
             If _parentForm IsNot Nothing Then
-                Call ApplyUndoRedoState(_parentForm)
+                Call _parentForm.SetUndoRedoState()
             End If
         End If
 

@@ -41,7 +41,7 @@ Partial Public Class frmEndOfDay_API
             Exit Sub
         End If
 
-        _payGroup = CType(ConvertPayGroup(GetGroupAt(_comodFiles.Groups, mtTimesheetStartDate)), ObsaTo.Core.PayGroup)
+        _payGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(CType(GetGroupAt(_comodFiles.Groups, mtTimesheetStartDate), clGroups.clPayGroup))
 
         Dim clockTimes As ObsaTo.Core.ClockTimes = Nothing
         If RosterSerialisation.RosterBridge.IsSupported(Username) Then
@@ -86,7 +86,7 @@ Partial Public Class frmEndOfDay_API
             For listIndex As Integer = 0 To clockTimesList.Count - 1
                 Dim clockTimesItem As clClockTimes = clockTimesList(listIndex)
                 For dayIndex As Integer = 0 To clockTimesItem.Days.Count - 1
-                    For entryIndex As Integer = 0 To GetClockEntryCount(clockTimesItem.Days(dayIndex).Entries) - 1
+                    For entryIndex As Integer = 0 To clockTimesItem.Days(dayIndex).Entries.Count - 1
                         For clockIndex As Integer = 0 To GetClockCount(clockTimesItem.Days(dayIndex).Entries(entryIndex).ClockTimes) - 1
                             With clockTimesItem.Days(dayIndex).Entries(entryIndex).ClockTimes(clockIndex)
                                 ' Only blank departments are filled; a department already set on a
@@ -137,7 +137,7 @@ Partial Public Class frmEndOfDay_API
         Dim prevTimesheetEnd As Date = prevTimesheetStart.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6))
         modAPITimesheetv2_0.Read(Me, Username, CType(0, ObsaTo.Core.TimesheetType), prevTimesheetStart, prevTimesheetEnd, _workingTimesheet, Nothing, False)
 
-        Dim payGroup As ObsaTo.Core.PayGroup = CType(ConvertPayGroup(GetGroupAt(_comodFiles.Groups, mtTimesheetStartDate)), ObsaTo.Core.PayGroup)
+        Dim payGroup As ObsaTo.Core.PayGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(CType(GetGroupAt(_comodFiles.Groups, mtTimesheetStartDate), clGroups.clPayGroup))
         _awardBase = modAPITimesheetv2_0.GetEightWeekOrFourWeekOr2WeekBaseTS_NEW(_comodMain.BridaToAPIv2_0, mtTimesheetStartDate, GetTimesheetEndDate(mTimesheetAPIv2_0), False,
                                                                               _comodFiles.GarviDex.ThisLocationIsPayrollBureau, Username,
                                                                               Not _comodFiles.GarviDex.FortnightlyRoster, payGroup, "", "")
@@ -237,8 +237,8 @@ Partial Public Class frmEndOfDay_API
             End If
         Next
 
-        ' Roster reading and writing happen only when IsValidText(Username) is False.
-        If Not IsValidText(Username) Then
+        ' Roster reading and writing happen only when RosterSerialisation.RosterBridge.IsSupported(Username) is False.
+        If Not RosterSerialisation.RosterBridge.IsSupported(Username) Then
             If _comodFiles.SiteSettings.RotatingRosters.Use AndAlso Not rosterFound Then
                 ' Inside this branch FortnightlyRoster is always True, so rosterEnd is start + 13.
                 ' The roster begins a week before BaseDate because the current day sits in the
@@ -246,7 +246,7 @@ Partial Public Class frmEndOfDay_API
                 If _isInitialized AndAlso _comodFiles.GarviDex.FortnightlyRoster Then
                     Dim rosterStart As Date = BaseDate.AddDays(-7)
                     Dim rosterEnd As Date = rosterStart.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
-                    Dim sinceStart As TimeSpan = SubtractDates(rosterStart, _comodFiles.SiteSettings.RotatingRosters.StartDate)
+                    Dim sinceStart As TimeSpan = rosterStart.Subtract(_comodFiles.SiteSettings.RotatingRosters.StartDate)
                     ' VB evaluates this as ((Days / 14) Mod WeekCount) + 1 in floating point, so
                     ' the week is 1-based. For example, 42 days with WeekCount 2 gives 3 Mod 2 + 1
                     ' = 2. A day count that is not a multiple leaves a fraction, which CInt rounds
@@ -259,7 +259,7 @@ Partial Public Class frmEndOfDay_API
                 Else
                     Dim rosterStart As Date = BaseDate
                     Dim rosterEnd As Date = rosterStart.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
-                    Dim sinceStart As TimeSpan = SubtractDates(rosterStart, _comodFiles.SiteSettings.RotatingRosters.StartDate)
+                    Dim sinceStart As TimeSpan = rosterStart.Subtract(_comodFiles.SiteSettings.RotatingRosters.StartDate)
                     ' Same 1-based week as the fortnightly branch, but the divisor follows the
                     ' roster length. For example, weekly with 28 days and WeekCount 4 gives 4 Mod
                     ' 4 + 1 = week 1.
@@ -294,7 +294,7 @@ Partial Public Class frmEndOfDay_API
         StatusLabels = New Label(SHIFT_SELECTOR_COUNT - 1) {}
         DetailLabels = New Label(SHIFT_SELECTOR_COUNT - 1) {}
 
-        CType(GetMainScrollBar(Me), Control).Parent = CType(GetShiftControlHost(Me), Control)
+        CType(GetMainScrollBar(Me), Control).Parent = GetShiftControlParent()
         LayoutScrollBar()
 
         ' A timesheet already submitted for this start date stops the review: the user is shown a
@@ -309,7 +309,7 @@ Partial Public Class frmEndOfDay_API
                     Else
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(621472), MsgBoxStyle.OkOnly, Nothing)
                     End If
-                    RunPendingUpdate()
+                    StartupHelpers.StartupTasks.RunStartupTask()
                     UnblockCallsToRefreshMe(False, False)
                     CloseForm(Me)
                     Exit Sub
@@ -331,7 +331,7 @@ Partial Public Class frmEndOfDay_API
         Dim periods As New List(Of clPeriod)
         ' Each PH part becomes a period on the current date, and these periods are passed to the
         ' time strip.
-        For partIndex As Integer = 0 To CountPHParts(phParts) - 1
+        For partIndex As Integer = 0 To phParts.Count - 1
             periods.Add(New clPeriod(New clTime(currentDate, phParts(partIndex).StartDate), New clTime(currentDate, phParts(partIndex).EndDate)))
         Next
 
@@ -339,27 +339,27 @@ Partial Public Class frmEndOfDay_API
             _timeStrip = New TimeStrip(_rowOffset, StripWidth, _lastHour, .Span, .BlockLength, periods)
         End With
 
-        SetControlBoundsSpecified(_timeStrip, 120 - _rowOffset, If(AppSettings.ControlHelpers.CaptureInProgress, 0, 35), 0, 0, BoundsSpecified.Location)
+        _timeStrip.SetBounds(120 - _rowOffset, If(AppSettings.ControlHelpers.CaptureInProgress, 0, 35), 0, 0, BoundsSpecified.Location)
         SetControlParent(_timeStrip, GetTimeStripParent())
         SetControlAnchor(_timeStrip, AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right)
 
         ' Any PH part switches the instruction label to alert colours and forces all shifts to be
         ' shown.
         If phParts.Count > 0 Then
-            If GetPublicHolidayEntry(_comodFiles.PubHols, currentDate) IsNot Nothing Then
-                SetLabelText(GetInstructionLabel(Me), ConcatStrings(GetObjectByIndex(621578),
+            If _comodFiles.PubHols.PubHolEntry(currentDate) IsNot Nothing Then
+                SetLabelText(lblInstruct, ConcatStrings(GetObjectByIndex(621578),
                                                                     FormatValue(BaseDate.AddDays(_currentDayIndex), GetObjectByIndex(621676)),
                                                                     GetObjectByIndex(621700)))
             Else
-                CType(GetInstructionLabel(Me), Label).Text = CStr(GetObjectByIndex(621578)) &
+                lblInstruct.Text = CStr(GetObjectByIndex(621578)) &
                                                              CStr(FormatValue(BaseDate.AddDays(_currentDayIndex), GetObjectByIndex(621676))) &
                                                              StringTable.StringTable.GetMessageText(621740)
             End If
-            CType(GetInstructionLabel(Me), Control).BackColor = GetAlertColor()
-            SetControlForeColor(GetInstructionLabel(Me), GetWhiteColor())
+            lblInstruct.BackColor = Color.DarkRed
+            SetControlForeColor(lblInstruct, GetWhiteColor())
             ShowAllShifts = True
         Else
-            CType(GetInstructionLabel(Me), Label).Text = CStr(ConcatStrings(StringTable.StringTable.GetMessageText(621578),
+            lblInstruct.Text = CStr(ConcatStrings(StringTable.StringTable.GetMessageText(621578),
                                                                             Format(BaseDate.AddDays(_currentDayIndex), CStr(GetObjectByIndex(621676))),
                                                                             StringTable.StringTable.GetMessageText(24932)))
         End If
@@ -376,7 +376,7 @@ Partial Public Class frmEndOfDay_API
                 Case modEnums.enmEndOfDayOpts.SHOW_ALL
                     CType(GetShowAllStaffRadio(Me), RadioButton).Checked = True
                 Case modEnums.enmEndOfDayOpts.HIDE_MATCH_ROSTER
-                    CType(GetExceptionsRadio(Me), RadioButton).Checked = True
+                    radOnlyShowExceptions.Checked = True
                 Case modEnums.enmEndOfDayOpts.HIDE_NO_PAY
                     SetRadioChecked(radHideNoPay, True)
             End Select
@@ -416,7 +416,7 @@ Partial Public Class frmEndOfDay_API
         RefreshDayNotes(ProcessLeaveIntoRoster)
 
         CType(GetHideLabelsPanel(Me), Control).Visible = False
-        If IsLicenceValid() AndAlso CountDepartments(_comodFiles.Depts.Items) > 0 Then
+        If Global.ClockOn.Rules.ClockOnHelpers.IsDeptPromptEnabled() AndAlso CountDepartments(_comodFiles.Depts.Items) > 0 Then
             CType(GetHideLabelsPanel(Me), Control).Visible = True
             With CType(GetShowDeptComboBox(Me), ComboBox)
                 ' The handler is removed before Clear and SelectedIndex = 0 so filling the list
@@ -428,7 +428,7 @@ Partial Public Class frmEndOfDay_API
                     AddComboItem(.Items, _comodFiles.Depts.Items(deptIndex).Name)
                 Next
                 .SelectedIndex = 0
-                AddSelectedIndexChangedHandler(cmbShowDept, New EventHandler(AddressOf HandleEndOfDayClick))
+                AddHandler cmbShowDept.SelectedIndexChanged, New EventHandler(AddressOf HandleEndOfDayClick)
             End With
         End If
 
@@ -466,15 +466,15 @@ Partial Public Class frmEndOfDay_API
             ShowMessageBox(Me, StringTable.StringTable.GetMessageText(621886), GetObjectByIndex(143256), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End If
 
-        RefreshDayStatus()
+        UpdateButtonStates()
 
         ' When False, the caller is left to unblock refreshes.
         If UnblockCallsToRefreshMeAtEnd Then
-            UnblockCallsToRefreshMe(True, Not IsValidText(Username))
+            UnblockCallsToRefreshMe(True, Not RosterSerialisation.RosterBridge.IsSupported(Username))
         End If
 
         ' Cleared after loading, so changes made during load cannot be undone.
-        ResetUndoHistory(_comodMain.rstUndoRedo)
+        _comodMain.rstUndoRedo.Reset()
         RefreshTimesheetData()
         NotifyParentForm()
     End Sub

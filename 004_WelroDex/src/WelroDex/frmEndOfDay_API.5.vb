@@ -61,7 +61,7 @@ Partial Public Class frmEndOfDay_API
     Private Sub SetLastInsertShiftMinutes(ByVal value As Integer)
         ReadLocOpts(Me, "", "")
         LocOpts.LastInsertIntoShiftMinutes = value
-        SaveFormLocation(Me)
+        _comodSerialise.WriteLocOpts(Me)
     End Sub
 
     Public Sub RemoveOverlappingShifts(ByRef TshUse As Timesheet, tDate As Date)
@@ -78,7 +78,7 @@ Partial Public Class frmEndOfDay_API
                 For k = j - 1 To 0 Step -1
                     Dim OtherStart As Date = Tday.Shifts(i).Splits(k).StartTime
                     Dim OtherFinish As Date = Tday.Shifts(i).Splits(k).EndTime
-                    If GetOverlapMinutes(Start, Finish, OtherStart, OtherFinish) > 0 Then
+                    If TimesheetUtilsv2_0.modAPITimesheetv2_0.OverlapMinutes(Start, Finish, OtherStart, OtherFinish) > 0 Then
                         Tday.Shifts(i).Splits.RemoveAt(j)
                         Exit For
                     End If

@@ -229,8 +229,8 @@ Partial Public Class frmEndOfDay_API
 
         NormaliseSplitDepartments(rs)
 
-        iStaffIndex = _comodFiles.StaffAPI.Staff_GetIndex(tShift.StaffCode, True)
-        iCurrentStaffIndex = App.RosterHelpers.CurrentStaff.Staff_GetIndex(tShift.StaffCode, True)
+        iStaffIndex = FindStaffIndex(_comodFiles.StaffAPI, tShift.StaffCode, True)
+        iCurrentStaffIndex = App.RosterHelpers.CurrentStaff.IndexOf(tShift.StaffCode, True)
 
         ' Shifts are updated only for staff found in StaffAPI, and balances are checked only when
         ' the staff member is also in CurrentStaff.

@@ -74,7 +74,7 @@ Exit_Routine:
         lblAccruals.Text = ""
         Dim lAccrualGroup As clGroups.clPayGroup = _comodFiles.Groups.GetPayGroupAt(mtTimesheetStartDate)
         If _comodFiles.GarviDex.SiteDoesNotUseAccruals Then Exit Sub
-        If Not PayGroupUsesAccruals(lAccrualGroup) Then Exit Sub
+        If Not lAccrualGroup.UsesAccruals() Then Exit Sub
 
         Dim lRows As clSubmitted.clRows = Nothing
         Dim lSubmitted As clSubmitted = TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(mtTimesheetStartDate, mTimesheetAPIv2_0, False, lRows)
@@ -86,12 +86,12 @@ Exit_Routine:
             ' Only negative balances are listed, and only when the employee has minutes in a role
             ' linked to that accrual.
             If Balances.AccrualValues(Acr) < 0 Then
-                Dim EmpRow As Integer = FindRowIndex(lSubmitted.Rows, StaffMember.Code)
+                Dim EmpRow As Integer = lSubmitted.Rows.IndexOf(StaffMember.Code)
                 If EmpRow <> -1 Then
                     Dim lAccrualLinks As List(Of String) = lAccrualGroup.AccrualLink(StaffMember.PayGroup, Balances.AccrualNames(Acr))
                     If lAccrualLinks.Count > 0 Then
                         For yy As Integer = 0 To lAccrualLinks.Count - 1
-                            If GetMinutesForRole(lSubmitted.Rows(EmpRow), lAccrualLinks(yy)) > 0 Then
+                            If lSubmitted.Rows(EmpRow).AccrualValueInHours(lAccrualLinks(yy)) > 0 Then
                                 ' The separator goes before every item except the first.
                                 If lblAccruals.Text <> "" Then lblAccruals.Text = lblAccruals.Text & StringTable.StringTable.GetMessageText(4824)
                                 If Not (Balances.AccrualValues(Acr) >= 0) Then
@@ -229,9 +229,9 @@ Exit_Routine:
                     ' split.
                     While last >= 0
                         If TimesheetUtilsv2_0._Split.modAPISplit.OverlapMinutes(sc1.Splits(first), sc1.Splits(last)) = 0 Then
-                            SetInvalidAt(currentControl, last, "")
+                            currentControl.Invalid(last) = ("")
                         Else
-                            SetInvalidAt(currentControl, last, CStr(GetObjectByIndex(622306)) & sc1.Splits(first).Department & StringTable.StringTable.GetMessageText(622348))
+                            currentControl.Invalid(last) = (CStr(GetObjectByIndex(622306)) & sc1.Splits(first).Department & StringTable.StringTable.GetMessageText(622348))
                         End If
                         last -= 1
                     End While

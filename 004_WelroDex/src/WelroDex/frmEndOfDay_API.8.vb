@@ -66,7 +66,7 @@ Partial Public Class frmEndOfDay_API
 
         ' The strip is repopulated only after the times are filled in, so it shows the new paid
         ' shift.
-        TimesheetUtilsv2_0.modAPITimesheetFillv2_0.InitialisePaidShiftTimes(lpRost.ShiftRef, Cloud.Session.modSession.Username, oStaffMem, mtTimesheetStartDate, miDayIndexBase14, _roster, False, _currentDay, msDepartmentFilter, _defaultClockTimes, _clockTimes, _comodFiles.GarviDex, _comodFiles.SiteSettings, CType(GetPaidGroup(_comodFiles.Groups, mtTimesheetStartDate), clGroups.clPayGroup))
+        TimesheetUtilsv2_0.modAPITimesheetFillv2_0.InitialisePaidShiftTimes(lpRost.ShiftRef, Cloud.Session.modSession.Username, oStaffMem, mtTimesheetStartDate, miDayIndexBase14, _roster, False, _currentDay, msDepartmentFilter, _defaultClockTimes, _clockTimes, _comodFiles.GarviDex, _comodFiles.SiteSettings, _comodFiles.Groups.GetPayGroupAt(mtTimesheetStartDate))
 
         UpdateSelectedStaffIndex()
 
@@ -96,13 +96,13 @@ Partial Public Class frmEndOfDay_API
     Private Sub StripMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim iIndex As Integer = CInt(CType(sender, RosterStripAPIv2_0).Name.Split("_"c)(1))
 
-        ForwardRosterStripMouseMove(_rosterStrips(iIndex), sender, e)
+        _rosterStrips(iIndex).RosterStrip_MouseMove(sender, e)
     End Sub
 
     Private Sub StripMouseRelease(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim iIndex As Integer = CInt(CType(sender, RosterStripAPIv2_0).Name.Split("_"c)(1))
 
-        ForwardRosterStripMouseUp(_rosterStrips(iIndex), sender, e)
+        _rosterStrips(iIndex).RosterStrip_MouseUp(sender, e)
     End Sub
 
     Private Sub StripMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -129,7 +129,7 @@ Partial Public Class frmEndOfDay_API
 
             If lpRost Is Nothing Then Exit Sub
 
-            iHour = rosFrom.RosterStrip_MouseUp2(e.X)
+            iHour = rosFrom.PointIsOverClockIndex(e.X)
 
             ' -1 means the click did not land on an hour.
             If iHour = -1 Then Exit Sub

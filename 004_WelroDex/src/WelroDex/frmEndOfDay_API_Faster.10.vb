@@ -58,7 +58,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
                 For j = 0 To Clocks.Count - 1
 
-                    X = Me._rosterStrips(i).Left + GetRosterTimeX(Me._rosterStrips(i), Clocks(j).Time)
+                    X = Me._rosterStrips(i).Left + Me._rosterStrips(i).GetTimeX(Clocks(j).Time)
 
                     If Clocks(j).IsAdded Then
                         g.DrawLine(addedpen, X, Me._rosterStrips(i).Top, X, Me._rosterStrips(i).Bottom)
@@ -100,7 +100,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
                     If _comodFiles.LocOpts.Time.HideRoleDept = False Then
 
-                        If GetExternalStatus() Then
+                        If Global.ClockOn.Rules.ClockOnHelpers.IsRolePromptEnabled() Then
 
                             ' When prompting at clock-out, the role goes on odd-indexed entries
                             ' and only if it is set. Otherwise it goes on even-indexed entries,

@@ -12,7 +12,7 @@ Partial Public Class frmEndOfDay_API_Faster
 		Dim Times As clClockTimes = If(miDayIndexBase14 > 6, ClockTimesAlternate, _clockTimes)
 		Dim AllClocks As New List(Of clClockTimes.clClock)
 		Dim DepartmentClocks As New List(Of clClockTimes.clClock)
-		Dim EntryIndex As Integer = FindEntryIndex(Times.Days(_dayOffset).Entries, StaffCode)
+		Dim EntryIndex As Integer = Times.Days(_dayOffset).Entries.IndexOf(StaffCode)
 		Dim ShowStaff As Boolean
 
 		If EntryIndex <> -1 Then
@@ -58,7 +58,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
 		' Always-shown staff skip the exception filters, but only while ShowStaff is still True.
 		' Hidden staff, and terminated staff with no splits, are not forced in.
-		If StaffIndex <> -1 AndAlso ShowStaff AndAlso IsAlwaysShownOnEod(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(StaffIndex).Code) Then
+		If StaffIndex <> -1 AndAlso ShowStaff AndAlso RosterRules2.StaffRosterHelpers.ShowsAlwaysOnEOD(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(StaffIndex).Code) Then
 			Return True
 		End If
 
@@ -79,7 +79,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
 			Dim PaidSplits As Integer = If(Shift Is Nothing, 0, TimesheetUtilsv2_0._Shift.modAPIShift.PaidSplitsForDepartments(Shift, msDepartmentFilter))
 			Dim ShiftDate As Date = mtTimesheetStartDate.AddDays(miDayIndexBase14)
-			Dim RosterShiftIndex As Integer = FindDayShiftIndex(_roster.Days(ShiftDate), StaffCode)
+			Dim RosterShiftIndex As Integer = Global.Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(_roster.Days(ShiftDate), StaffCode)
 
 			' The pay-by-roster methods judge by clock tolerances, and the other methods compare
 			' paid minutes with rostered minutes.
@@ -103,7 +103,7 @@ Partial Public Class frmEndOfDay_API_Faster
 			End If
 
 			Dim ShiftDate As Date = mtTimesheetStartDate.AddDays(miDayIndexBase14)
-			Dim RosterShiftIndex As Integer = FindDayShiftIndex(_roster.Days(ShiftDate), StaffCode)
+			Dim RosterShiftIndex As Integer = Global.Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(_roster.Days(ShiftDate), StaffCode)
 			' Without a rostered shift the shift cannot be indexed, so staff with no clocks and no
 			' pay stay hidden.
 			If RosterShiftIndex <= -1 Then

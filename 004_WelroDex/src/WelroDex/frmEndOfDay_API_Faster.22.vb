@@ -50,7 +50,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
         If oThisShift.Splits.Count > 0 Then
             ' Find which staff entry this is for
-            iStaff = FindEntryIndex(oClockTimes.Days(_dayOffset).Entries, n)
+            iStaff = oClockTimes.Days(_dayOffset).Entries.IndexOf(n)
 
             ' now work out the shift date
             dtRosterDate = mtTimesheetStartDate.AddDays(miDayIndexBase14)

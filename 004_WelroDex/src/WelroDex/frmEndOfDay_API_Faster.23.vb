@@ -149,7 +149,7 @@ Partial Public Class frmEndOfDay_API_Faster
         End If
 
         App.RosterHelpers.CheckUserSiteAccess(Me, CStr(cob.SelectedItem), _access)
-        RunStaticAction()
+        StartupHelpers.StartupTasks.RunStartupTask()
 
         If IsBeforeUnsubmittedPeriod(mtTimesheetStartDate.AddDays(miDayIndexBase14)) = True Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(625618), MsgBoxStyle.OkOnly, Nothing)

@@ -188,7 +188,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
         pGroup = CType(_comodFiles.Groups.GetPayGroupAt(mtTimesheetStartDate), clGroups.clPayGroup)
         If _comodFiles.GarviDex.SiteDoesNotUseAccruals Then Exit Sub
-        If Not PayGroupUsesAccruals(pGroup) Then Exit Sub
+        If Not pGroup.UsesAccruals() Then Exit Sub
 
         staffmembers = TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(mtTimesheetStartDate, mTimesheetAPIv2_0, False, Nothing)
 

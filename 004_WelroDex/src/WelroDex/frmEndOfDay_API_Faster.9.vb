@@ -278,7 +278,7 @@ CheckReadOnly:
         sh = New Roster.Shift
 
         If miDayIndexBase14 = 0 Then
-            indx = FindDayShiftIndex(PreviousDayRoster, sCode)
+            indx = Global.Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(PreviousDayRoster, sCode)
             If indx = -1 Then Return sh
 
             sh = PreviousDayRoster.Shifts(indx)
@@ -339,7 +339,7 @@ CheckReadOnly:
             Return shRoster
         End If
 
-        iShiftIndex = FindDayShiftIndex(NextDayRoster, sCode)
+        iShiftIndex = Global.Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(NextDayRoster, sCode)
         If iShiftIndex = -1 Then Return shRoster
 
         shRoster = NextDayRoster.Shifts(iShiftIndex)

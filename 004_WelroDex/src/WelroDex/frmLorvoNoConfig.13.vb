@@ -364,6 +364,10 @@ Partial Public Class frmLorvoNoConfig
         Return DirectCast(resources, System.Resources.ResourceManager).GetString(DirectCast(name, String))
     End Function
 
+    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+        Return Global.StringTable.StringTable.GetMessageText(id)
+    End Function
+
     ''' <summary>
     ''' Tree returns the grid's GridTree, which is the object the line color and line style setters
     ''' below expect.

@@ -9,7 +9,7 @@ Partial Public Class frmNewLookMain
     ''' and reloads the view once at the end, or opens a dialog and returns early with handled set
     ''' to True.
     ''' </summary>
-    Private Sub ProcessOptionSelection(ByVal sender As Object, ByVal previousIndex As Integer, ByVal selectedIndex As Integer, ByRef handled As Boolean)
+    Private Sub ProcessOptionSelection(ByVal sender As Object, ByVal previousIndex As Integer, ByVal selectedIndex As Integer, ByRef handled As Boolean) Handles cboOptions.SelectedIndexChanging
         ' Set only when a filter actually changes, so choosing the option already active does not
         ' reload the view.
         Dim reload As Boolean = False

@@ -6,7 +6,7 @@ Partial Public Class frmNewLookMain
     ''' Cancelling keeps the window open, so each press of close steps back one menu level before
     ''' the child windows are ever closed.
     ''' </summary>
-    Private Sub OnMainFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+    Private Sub OnMainFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         ' Without the new look enabled the window cannot be closed from here at all.
         If Not IsNewLookEnabled() Then
             e.Cancel = True
@@ -248,7 +248,7 @@ Partial Public Class frmNewLookMain
         App.RosterHelpers.SaveRoster(Me, GetRosterApiV1(GetLeaveTemplateList(Me)), GetLeaveTemplateList(Me).GetRosterAPIv2_0(), App.RosterHelpers.RosterType)
     End Sub
 
-    Private Sub RefreshRosterForDate(ByVal weekStartDate As Date)
+    Private Sub RefreshRosterForDate(ByVal weekStartDate As Date) Handles RosterListForm.SelectedDate
         RefreshRoster(weekStartDate, False)
     End Sub
 

@@ -133,7 +133,7 @@ Partial Public Class frmNewLookMain
 
     End Sub
 
-    Private Sub ApplySiteSelection(ByVal sender As Object, ByVal pintOldIndex As Integer, ByVal pintNewIndex As Integer, ByRef pblnCancel As Boolean)
+    Private Sub ApplySiteSelection(ByVal sender As Object, ByVal pintOldIndex As Integer, ByVal pintNewIndex As Integer, ByRef pblnCancel As Boolean) Handles cboSite.SelectedIndexChanging
 
         ' Cancelling keeps the combo on the old index.
         If Not IsNewLookEnabled() Then
@@ -177,7 +177,7 @@ Partial Public Class frmNewLookMain
 
     End Sub
 
-    Private Sub LoadDateRange(ByVal pdteStart As Date, ByVal pdteEnd As Date, ByVal pblnRefresh As Boolean)
+    Private Sub LoadDateRange(ByVal pdteStart As Date, ByVal pdteEnd As Date, ByVal pblnRefresh As Boolean) Handles TimesheetListForm.SelectedDate
 
         Using lWaiting As New AppSettings.ControlHelpers.WaitingOverlay(Me)
 

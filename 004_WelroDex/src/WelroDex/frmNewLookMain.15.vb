@@ -45,6 +45,7 @@ Partial Public Class frmNewLookMain
 
    Public Sub GetUCTRosterControl()
       SetRosterView(New RosterForms2.RosterEditor())
+      AddHandler CType(GetRosterView(), RosterForms2.RosterEditor).UpdateAlerts, AddressOf RefreshAlerts
    End Sub
 
 #Region "Main Menu"
@@ -126,7 +127,7 @@ Partial Public Class frmNewLookMain
       End Using
    End Sub
 
-   Private Sub ReloadRosterData(copyShifts As Boolean, copyLeave As Boolean, copyBreaks As Boolean, copyNotes As Boolean, useWorkingRoster As Boolean)
+   Private Sub ReloadRosterData(copyShifts As Boolean, copyLeave As Boolean, copyBreaks As Boolean, copyNotes As Boolean, useWorkingRoster As Boolean) Handles RosterListForm.CreateClicked
       Dim dlg As New Models.RosterCopyForm(_comodMain.GetRosterFileDates(Me, RosterHelpers.RosterDate, RosterHelpers.IsLocked, False, False, False, modSession.enumStatus.ALL, True, False, Nothing),
                                           RosterHelpers.GetTemplateNames(Me, True), False,
                                           copyShifts, copyLeave, copyBreaks, copyNotes, useWorkingRoster)

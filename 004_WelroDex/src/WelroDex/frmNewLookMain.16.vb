@@ -33,7 +33,7 @@ Partial Public Class frmNewLookMain
         ConfigureSportalMenu()
     End Sub
 
-    Private Sub ShowContextMenu(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowContextMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nnoOptions.Click
         If Not IsNewLookEnabled() Then Exit Sub
         InitPayrollFormat()
         ' The menu opens left-aligned at the right edge of nnoOptions, 5 pixels below the top of
@@ -41,19 +41,19 @@ Partial Public Class frmNewLookMain
         ShowContextMenu(GetRosterTag(Me), Me, New Point(GetRight(nnoOptions), GetTop(GetOptionsNotify(Me)) + 5), LeftRightAlignment.Left)
     End Sub
 
-    Private Sub ShowFormattedMessage(ByVal intNumber As Integer)
+    Private Sub ShowFormattedMessage(ByVal intNumber As Integer) Handles mfrmNewLookLeaveTemplateList.SelectedLeaveTemplate
         Dim strPrefix As String = Global.StringTable.StringTable.GetMessageText(837146)
         ' The file name is prefix, then the fortnightly or other suffix, then the number as text.
         Dim objSuffix As Object = If(_comodFiles.GarviDex.FortnightlyRoster, GetResourceByIndex(246902), GetResourceByIndex(246926))
         LoadRosterFile(CStr(ConcatThreeStrings(strPrefix, objSuffix, ConvertIntToText(intNumber))), False)
     End Sub
 
-    Private Sub ShowAlertsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowAlertsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nnoNotify.Click
         Dim frmA As New frmNewLookAlerts(_alerts)
         frmA.ShowDialog(Me)
     End Sub
 
-    Private Sub LoadRosterView(ByVal blnOption1 As Boolean, ByVal blnOption2 As Boolean, ByVal blnOption3 As Boolean, ByVal blnOption4 As Boolean)
+    Private Sub LoadRosterView(ByVal blnOption1 As Boolean, ByVal blnOption2 As Boolean, ByVal blnOption3 As Boolean, ByVal blnOption4 As Boolean) Handles TemplateListForm.CreateClicked
         Dim lstFiles As List(Of String) = Nothing
         Dim frmDates As New Global.Models.RosterCopyForm(GetRosterFileDates(Me, Global.App.RosterHelpers.RosterDate, Global.App.RosterHelpers.IsLocked, , , , , True, , lstFiles),
                                                          Global.App.RosterHelpers.GetTemplateNames(Me, True), True, blnOption1, blnOption2, blnOption3, blnOption4, False)
@@ -97,11 +97,11 @@ Partial Public Class frmNewLookMain
         LoadMainView(Date.MinValue, Date.MinValue)
     End Sub
 
-    Private Sub ShowStatusMessage(ByVal strFile As String)
+    Private Sub ShowStatusMessage(ByVal strFile As String) Handles TemplateListForm.SelectedTemplate
         LoadRosterFile(strFile, False)
     End Sub
 
-    Private Sub ShowMessageById(ByVal intMonth As Integer)
+    Private Sub ShowMessageById(ByVal intMonth As Integer) Handles RotationListForm.SelectedRotation
         ShowRosterMonth(intMonth, False)
     End Sub
 

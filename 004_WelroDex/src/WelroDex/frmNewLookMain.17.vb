@@ -153,6 +153,7 @@ Partial Public Class frmNewLookMain
             rItems.Add(StringResources2.StringTable.GetMessageText(882718))
         End If
 
+        JoinMenuItems(rItems)
         ' This only drops the local reference; the collection remains owned by the menu.
         rItems = Nothing
     End Sub

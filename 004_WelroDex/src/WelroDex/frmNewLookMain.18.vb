@@ -20,7 +20,7 @@ Partial Public Class frmNewLookMain
         Dim exePath As String
         Dim allowedUsers As String()
 
-        With Menu.MenuItems
+        With mnuSettings.MenuItems
             ' Clearing first stops a second call from duplicating every menu. Menus appear in the
             ' order they are added, so reordering these calls moves them on screen.
             .Clear()
@@ -201,6 +201,7 @@ Partial Public Class frmNewLookMain
             End If
 
         End With
+        JoinMenuItems(mnuSettings.MenuItems)
 
     End Sub
 End Class

@@ -10,7 +10,7 @@ Partial Public Class frmNewLookMain
 
         If _comodFiles.GarviDex.CentralisedPayrollBureau Then
             If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
-                Call HandleBureauMenuItemClick(CType(sender, MenuItem))
+                Call ProcessMenuItem(CType(sender, MenuItem))
                 ' Leaving here keeps the standard handling below from also running for the same
                 ' bureau click.
                 Exit Sub
@@ -20,6 +20,19 @@ Partial Public Class frmNewLookMain
         ' Resolves to the one-argument MenuItem overload; CType throws if sender is not a
         ' MenuItem.
         Call HandleMenuItemClick(CType(sender, MenuItem))
+    End Sub
+
+    ''' <summary>
+    ''' The menus are built at run time: each item without items of its own is joined here.
+    ''' </summary>
+    Private Sub JoinMenuItems(ByVal items As Menu.MenuItemCollection)
+        For Each item As MenuItem In items
+            If item.MenuItems.Count = 0 Then
+                AddHandler item.Click, AddressOf HandleMenuItemClick
+            Else
+                JoinMenuItems(item.MenuItems)
+            End If
+        Next
     End Sub
 
 End Class

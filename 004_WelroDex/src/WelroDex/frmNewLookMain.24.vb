@@ -60,7 +60,7 @@ Partial Public Class frmNewLookMain
         End If
     End Sub
 
-    Private Overloads Sub OnFormClosing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Overloads Sub OnFormClosing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         DebugAPI()
     End Sub
 
@@ -92,13 +92,13 @@ Partial Public Class frmNewLookMain
     ''' <summary>
     ''' Modal, so the main window is blocked until the helpdesk closes.
     ''' </summary>
-    Private Sub ShowHelpdesk(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowHelpdesk(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nnoNotifyAssistance.Click
         Dim frm As New frmNewLookHelpdesk
 
         frm.ShowDialog()
     End Sub
 
-    Private Sub ShowMessageCentre(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowMessageCentre(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nfIconMesageCentre.Click
         Dim frm As New frmNewLookMessageCentre
 
         frm.ShowDialog()
@@ -160,7 +160,7 @@ Partial Public Class frmNewLookMain
         End If
     End Sub
 
-    Private Sub HandleItemCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs)
+    Private Sub HandleItemCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles cboOptions.ItemCheck
         If Not _isDirty Then
             If _viewMode = ViewMode.Timesheet Then
                 If GetBudgetList(Me) IsNot Nothing Then
@@ -242,7 +242,7 @@ Partial Public Class frmNewLookMain
 
     End Function
 
-    Private Sub DarkModeChanged(sender As Object, e As EventArgs)
+    Private Sub DarkModeChanged(sender As Object, e As EventArgs) Handles ncbDarkMode.CheckedChanged
         ' Options are written only while _isInitialised is False.
         If Not _isInitialised Then
             ' Re-read options first so only the one changed field differs from what is stored.
@@ -261,7 +261,7 @@ Partial Public Class frmNewLookMain
         End If
     End Sub
 
-    Private Sub SaveLocalOptions(sender As Object, e As EventArgs)
+    Private Sub SaveLocalOptions(sender As Object, e As EventArgs) Handles nckAAAMode.CheckedChanged
         If Not _isInitialised Then
             ReadLocOpts(Me, "", "")
 

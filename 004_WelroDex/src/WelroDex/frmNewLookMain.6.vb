@@ -4,7 +4,7 @@ Namespace WelroDex
 Partial Public Class frmNewLookMain
     Inherits Form
 
-    Private Sub OnFormLoad(sender As Object, e As EventArgs)
+    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles Me.Shown
         ' Setting Normal first makes the Maximized assignment a real state change, so the window
         ' maximises even if it was already marked Maximized.
         Me.WindowState = FormWindowState.Normal
@@ -212,7 +212,7 @@ Partial Public Class frmNewLookMain
 
     End Sub
 
-    Private Sub EnsureButtonCreated(sender As Object, e As EventArgs) Handles nlbClockTimes.Click
+    Private Sub EnsureButtonCreated(sender As Object, e As EventArgs) Handles nlbClockTimes.Click, nlbRosters.Click, nlbTimesheets.Click, nlbStaff.Click, nlbReports.Click, nlbDashboard.Click, nlbPayroll.Click
         ' Static keeps this value between calls for the same form instance.
         Static lastButton As NewLineButton = Nothing
 

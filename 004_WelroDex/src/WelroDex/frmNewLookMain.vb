@@ -144,7 +144,7 @@ Partial Public Class frmNewLookMain
     End Sub
 
     Friend Shared Function GetAaaModeCheckBox(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).AaaModeCheckBox
+        Return DirectCast(target, frmNewLookMain).nckAAAMode
     End Function
 
     Friend Shared Function GetAlertDetailCount(ByVal target As Object) As Integer
@@ -152,11 +152,11 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetDarkModeCheckBox(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).DarkModeCheckBox
+        Return DirectCast(target, frmNewLookMain).ncbDarkMode
     End Function
 
     Friend Shared Function GetDashboardButton(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).DashboardButton
+        Return DirectCast(target, frmNewLookMain).nlbDashboard
     End Function
 
     Friend Shared Function GetDepartmentCount(ByVal target As Object) As Integer
@@ -168,7 +168,7 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetLeaveTemplateList(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).mfrmNewLookLeaveTemplateList
+        Return DirectCast(target, frmNewLookMain).RosterView
     End Function
 
     Friend Shared Function GetLoggedInAsLabel(ByVal target As Object) As Object
@@ -180,11 +180,11 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetLogoutLink(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).LogoutLink
+        Return DirectCast(target, frmNewLookMain).nllLogout
     End Function
 
     Friend Shared Function GetMainPanel(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).MainPanel
+        Return DirectCast(target, frmNewLookMain).pnlMain
     End Function
 
     Friend Shared Function GetMyMyobEmail(ByVal target As Object) As Object
@@ -196,11 +196,11 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetNotifyIcon(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).NotifyIcon
+        Return DirectCast(target, frmNewLookMain).nnoNotify
     End Function
 
     Friend Shared Function GetOptionsCombo(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).OptionsCombo
+        Return DirectCast(target, frmNewLookMain).cboOptions
     End Function
 
     Friend Shared Function GetPassword(ByVal target As Object) As Object
@@ -208,11 +208,11 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetPayrollButton(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).PayrollButton
+        Return DirectCast(target, frmNewLookMain).RosterListForm
     End Function
 
     Friend Shared Function GetPayrollButton2(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).PayrollButton
+        Return DirectCast(target, frmNewLookMain).nlbPayroll
     End Function
 
     Friend Shared Function GetPremierConnectType(ByVal target As Object) As Object
@@ -220,7 +220,7 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetRebrandPicture(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).RebrandPicture
+        Return DirectCast(target, frmNewLookMain).picRebrand
     End Function
 
     Friend Shared Function GetReportsButton(ByVal target As Object) As Object
@@ -232,11 +232,11 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetRosterList(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).RosterListForm
+        Return DirectCast(target, frmNewLookMain).TemplateListForm
     End Function
 
     Friend Shared Function GetRostersButton(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).RostersButton
+        Return DirectCast(target, frmNewLookMain).nlbRosters
     End Function
 
     Friend Shared Function GetRotationList(ByVal target As Object) As Object
@@ -248,7 +248,7 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetSiteCombo(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).SiteCombo
+        Return DirectCast(target, frmNewLookMain).cboSite
     End Function
 
     Friend Shared Function GetSiteCount2(ByVal sites As Object) As Integer
@@ -260,7 +260,7 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetStaffButton(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).StaffButton
+        Return DirectCast(target, frmNewLookMain).nlbStaff
     End Function
 
     Friend Shared Function GetStringCount(ByVal target As Object) As Integer
@@ -272,11 +272,11 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Shared Function GetTimesheetsButton(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).TimesheetsButton
+        Return DirectCast(target, frmNewLookMain).nlbTimesheets
     End Function
 
     Friend Shared Function GetTitleLabel(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookMain).TitleLabel
+        Return DirectCast(target, frmNewLookMain).nlbTitle
     End Function
 
     Friend Shared Function GetUserName(ByVal target As Object) As Object
@@ -292,7 +292,7 @@ Partial Public Class frmNewLookMain
     End Sub
 
     Friend Shared Sub SetClockTimesButton2(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, frmNewLookMain).ClockTimesButton = DirectCast(value, NewLineButton)
+        DirectCast(target, frmNewLookMain).nlbClockTimes = DirectCast(value, NewLineButton)
     End Sub
 
     Friend Shared Sub SetComboCheckBoxes(ByVal target As Object, ByVal value As Boolean)
@@ -324,7 +324,7 @@ Partial Public Class frmNewLookMain
     End Sub
 
     Friend Shared Sub SetPayrollButton(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, frmNewLookMain).PayrollButton = DirectCast(value, NewLineButton)
+        DirectCast(target, frmNewLookMain).nlbPayroll = DirectCast(value, NewLineButton)
     End Sub
 
     Friend Shared Sub SetSelectedIndex(ByVal target As Object, ByVal value As Integer)
@@ -352,7 +352,7 @@ Partial Public Class frmNewLookMain
     End Function
 
     Friend Function GetSettingsMenu() As NewContextMenu
-        Return _settingsMenu
+        Return mnuSettings
     End Function
 
     Friend Function GetTemplateListForm() As frmNewLookTemplateList
@@ -450,5 +450,111 @@ Partial Public Class frmNewLookMain
     Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
         Return Global.WelroDex._comodMain.UseRebrandDarkMode()
     End Function
+
+    ' The options menu, its icon and the other line button and icons of this window.
+    Friend Shared Function GetRosterTag(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).mnuSettings
+    End Function
+
+    Friend Shared Function GetOptionsNotify(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).nnoOptions
+    End Function
+
+    Friend Shared Function GetCalendarNotify(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).nnoCalendar
+    End Function
+
+    Friend Shared Function GetClockTimesLine(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).nlbClockTimes
+    End Function
+
+    Friend Shared Function GetIconMessageCentre(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).nfIconMesageCentre
+    End Function
+
+    Friend Shared Function GetTitleBarControl(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).CustomTitleBar1
+    End Function
+
+    Friend Shared Function GetTop(ByVal target As Object) As Integer
+        Return DirectCast(target, Control).Top
+    End Function
+
+    Friend Shared Sub SetCountBackColour(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, NewNotifyIcon).CountBackColour = value
+    End Sub
+
+    Friend Shared Function GetMenuItems(ByVal menu As Object) As Object
+        Return DirectCast(menu, Menu).MenuItems
+    End Function
+
+    Friend Shared Sub RemoveMenuItemByKey(ByVal items As Object, ByVal key As String)
+        DirectCast(items, Menu.MenuItemCollection).RemoveByKey(key)
+    End Sub
+
+    ' The views the main panel holds: each getter and its setter read and write one field.
+    Friend Shared Sub OpenRosterList(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).RosterListForm = DirectCast(value, frmNewLookRosterList)
+    End Sub
+
+    Friend Sub SetRosterListForm(ByVal value As Object)
+        RosterListForm = DirectCast(value, frmNewLookRosterList)
+    End Sub
+
+    Friend Function GetOpenRosterForm() As Object
+        Return TemplateListForm
+    End Function
+
+    Friend Shared Sub OpenTemplateList(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).TemplateListForm = DirectCast(value, frmNewLookTemplateList)
+    End Sub
+
+    Friend Sub SetTemplateListForm(ByVal value As Object)
+        TemplateListForm = DirectCast(value, frmNewLookTemplateList)
+    End Sub
+
+    Friend Shared Sub ShowRotationList(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).RotationListForm = DirectCast(value, frmNewLookRotationList)
+    End Sub
+
+    Friend Sub SetRotationListForm(ByVal value As Object)
+        RotationListForm = DirectCast(value, frmNewLookRotationList)
+    End Sub
+
+    Friend Shared Sub OpenTimesheetList(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).TimesheetListForm = DirectCast(value, frmNewLookTimesheetList)
+    End Sub
+
+    Friend Shared Function GetMainContext(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).mfrmNewLookLeaveTemplateList
+    End Function
+
+    Friend Sub SetLeaveTemplateListForm(ByVal value As Object)
+        mfrmNewLookLeaveTemplateList = DirectCast(value, frmNewLookLeaveTemplateList)
+    End Sub
+
+    Friend Shared Function GetBudgetList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).mfrmNewLookTimesheet
+    End Function
+
+    Friend Shared Sub ShowTimesheet(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).mfrmNewLookTimesheet = DirectCast(value, frmNewLookTimesheet_API.INewLookTimesheet)
+    End Sub
+
+    Friend Sub SetTimesheetView(ByVal value As Object)
+        mfrmNewLookTimesheet = DirectCast(value, frmNewLookTimesheet_API.INewLookTimesheet)
+    End Sub
+
+    Friend Shared Function GetSalesList(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMain).mfrmNewLookPayroll_API
+    End Function
+
+    Friend Shared Sub OpenPayrollApi(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookMain).mfrmNewLookPayroll_API = DirectCast(value, frmNewLookPayroll_API)
+    End Sub
+
+    Friend Sub SetRosterView(ByVal value As Object)
+        RosterView = DirectCast(value, RosterUi.RosterControls.RosterControl)
+    End Sub
 End Class
 End Namespace

@@ -261,5 +261,131 @@ Partial Public Class frmNewLookMessageCentre
     Friend Shared Function IsSystemEngineerUser(ByVal access As Object) As Boolean
         Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
+
+    Friend Shared Function GetDepartmentFilter(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).pnlDepartments
+    End Function
+
+    Friend Shared Function GetFirstTabPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).pnlReplyTo
+    End Function
+
+    Friend Shared Function GetFirstTabOptionsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nlPnlAttach
+    End Function
+
+    Friend Shared Function GetMessageCountLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).lblMsgCount
+    End Function
+
+    Friend Shared Function GetMessageLengthLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).lblMsgLen
+    End Function
+
+    Friend Shared Function GetTotalCostLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).lblTotCost
+    End Function
+
+    Friend Shared Function GetSelectAllCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nlchkSelAllorNone
+    End Function
+
+    Friend Shared Function GetRequireEmployeeConfirmCheckBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).chkReqEmpConfirm
+    End Function
+
+    Friend Shared Function GetNotesGrid(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nlGrdStaff
+    End Function
+
+    Friend Shared Function GetNotesTabs(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nssMain
+    End Function
+
+    Friend Shared Function GetViewSelector(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookMessageCentre).nssMain
+    End Function
+
+    Friend Shared Sub AutoSizeGridColumns(ByVal grid As Object)
+        DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGrid).AutoSizeCols()
+    End Sub
+
+    Friend Shared Function ConvertTextToHtml(ByVal utils As Object, ByVal text As Object) As Object
+        Return DirectCast(utils, Utils).TextStringToHTML(CStr(text))
+    End Function
+
+    Friend Shared Function ShortenSmsText(ByVal utils As Object, ByVal text As Object) As Object
+        Return DirectCast(utils, Utils).ReduceTxtForSMS(CStr(text))
+    End Function
+
+    Friend Shared Function ConvertToStaffForPrinting(ByVal staffList As Object) As Object
+        Return Global.Availability.Dialogs.AvailabilityForm.ConvertStaffForPrinting(staffList)
+    End Function
+
+    Friend Shared Function CountEmailMessages(ByVal messages As Object) As Integer
+        Return DirectCast(messages, ICollection).Count
+    End Function
+
+    Friend Shared Function FormatEntry(ByVal member As Object) As String
+        Return RosterRules2.StaffRosterHelpers.GetEntryEmail(DirectCast(member, clStaff.Entry))
+    End Function
+
+    Friend Shared Function FormatEntryLabel(ByVal member As Object) As String
+        Return RosterRules2.StaffRosterHelpers.GetMobileNo(DirectCast(member, clStaff.Entry))
+    End Function
+
+    Friend Shared Function GetPlaceholderImage() As Object
+        Return My.Computer
+    End Function
+
+    Friend Shared Function GetFileInfoAt(ByVal fileSystem As Object, ByVal filePath As Object) As Object
+        Return DirectCast(fileSystem, Microsoft.VisualBasic.MyServices.FileSystemProxy).GetFileInfo(CStr(filePath))
+    End Function
+
+    Friend Shared Function GetFileLength(ByVal fileInfo As Object) As Long
+        Return DirectCast(fileInfo, System.IO.FileInfo).Length
+    End Function
+
+    Friend Shared Function GetRowValue2(ByVal row As Object, ByVal columnName As Object) As Object
+        Return DirectCast(row, C1.Win.C1FlexGrid.Row)(CStr(columnName))
+    End Function
+
+    Friend Shared Function IsValidEmailAddress(ByVal email As Object, ByVal blankIsValid As Boolean) As Boolean
+        Return Utils.ValidEmail(CStr(email), blankIsValid)
+    End Function
+
+    ''' <summary>
+    ''' A staff code counts when the code is one of the site's mobile-app users read at load.
+    ''' </summary>
+    Private Function IsValidStaffCode(ByVal staffCode As String) As Boolean
+        Return _departmentList IsNot Nothing AndAlso _departmentList.Contains(staffCode)
+    End Function
+
+    Friend Shared Function RunSportalSql(ByVal sql As Object) As Object
+        Return SportalRestAPI.restModSportal.Run_SportalSqlCmd(CStr(sql))
+    End Function
+
+    Friend Shared Sub SetTextBoxValue(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Control).Text = CStr(value)
+    End Sub
+
+    ''' <summary>
+    ''' The portal server that portal queries (such as the sportal_users lookup) are sent to.
+    ''' </summary>
+    Private ReadOnly Property DataConnection As String
+        Get
+            Return modSportal.WhichSportalServer
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Runs a portal query through the portal bridge and names the table; Nothing when the portal
+    ''' gives no table back.
+    ''' </summary>
+    Friend Shared Function LoadDataTable(ByVal server As String, ByVal sql As String, ByVal tableName As String) As DataTable
+        Dim table As DataTable = SportalRestAPI.restModSportal.Get_SportalTable(sql)
+        If table IsNot Nothing Then table.TableName = tableName
+        Return table
+    End Function
 End Class
 End Namespace

@@ -22,5 +22,14 @@ Public Class frmNewLookPayLevelAutoAdjustCreate
 
     End Sub
 
+    Public Sub New(ByVal QualificationIndex As Integer, ByRef Qualification As clQualifications, ByVal SetTo As String, ByVal MonthToChange As Integer, ByVal EditIndex As Integer)
+        InitializeComponent()
+
+        ReplaceWithNewLookControls()
+
+        Me.Initialise(QualificationIndex, Qualification, SetTo, MonthToChange, EditIndex)
+
+    End Sub
+
 End Class
 End Namespace

@@ -7,7 +7,7 @@ Partial Public Class frmNewLookPayroll_API
 
     Public Sub New()
 
-        InitializeControls()
+        InitializeComponent()
 
         ' Only these two usernames start with processing disabled and see the checkbox that turns
         ' it on; every other user processes directly and never sees it.

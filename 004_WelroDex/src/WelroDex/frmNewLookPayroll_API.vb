@@ -77,5 +77,53 @@ Partial Public Class frmNewLookPayroll_API
     Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
         Return Global.WelroDex._comodMain.UseRebrandDarkMode()
     End Function
+
+    Friend Shared Function ConvertGlobalToParallelSettings(ByVal settings As Object) As clGlobalSettings
+        Return ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(DirectCast(settings, clGlobalSettings))
+    End Function
+
+    Friend Shared Function FindCompanyFileIndex(ByVal mappings As Object, ByVal siteName As String) As Integer
+        Return DirectCast(mappings, clGlobalSettings.MyobSettings).IndexOfCompanyFile(siteName)
+    End Function
+
+    Friend Shared Function OpenPayrollOutput(ByVal form As Object, ByVal payrollFormat As modEnums.enmPayrollFormat) As PayrollExporter.IAppInfo
+        Return DialogLauncher.PayrollDatabaseFactory.CreateDatabase(DirectCast(form, Form), payrollFormat)
+    End Function
+
+    Friend Shared Function GetDbAppTitle(ByVal payrollDb As Object) As String
+        Return DirectCast(payrollDb, PayrollExporter.IAppInfo).App_Title
+    End Function
+
+    Friend Shared Function GetDbOutputType(ByVal payrollDb As Object) As String
+        Return DirectCast(payrollDb, PayrollExporter.IAppInfo).OutputType()
+    End Function
+
+    Friend Shared Function GetMaxColumnsPerSection(ByVal printData As Object) As Integer
+        Return DirectCast(printData, clPrintData).MaxColumnsInASection()
+    End Function
+
+    Friend Shared Function GetSectionColumns(ByVal section As Object, ByVal twoPagesWide As Boolean) As Integer
+        Return DirectCast(section, clPrintData.SectionDetail).ColumnCount(twoPagesWide)
+    End Function
+
+    Friend Shared Function GetOptionCheckBox(ByVal printForm As Object) As Object
+        Return DirectCast(printForm, DepartmentPrinting.PrintOptionsForm).chkOpt
+    End Function
+
+    Friend Shared Function GetPrintButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookPayroll_API).ncoPrint
+    End Function
+
+    Friend Shared Function GetRefreshValue() As Image
+        Return AppResources.ImageResources.refresh
+    End Function
+
+    Friend Shared Sub ReadPayGroups(ByVal batchCode As String)
+        _comodSerialise.CentralisedReadPayGroups(batchCode)
+    End Sub
+
+    Friend Shared Function SanitiseFileName(ByVal fileName As String) As String
+        Return _comodMain.RemoveInvalidFileNameChars(fileName)
+    End Function
 End Class
 End Namespace

@@ -504,7 +504,7 @@ Partial Public Class frmNewLookStaffEdit_API
         ctlB = nchkOverrideHideFromNonAdminValue
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         SetNchkOverrideHideFromNonAdminValue(Me, CType(ctlB, NewCheckBox))
-        chkOverrideHideFromNonAdminValue = CType(ctlA, CheckBox)
+        OverrideHideFromNonAdminCheck = CType(ctlA, CheckBox)
 
         ctlB = chkOverrideMobileSet
         ctlA = CType(ReadOverrideMobileSet(Me), Control)
@@ -524,11 +524,11 @@ Partial Public Class frmNewLookStaffEdit_API
         SetNchkOverrideEmailSet(Me, CType(ctlA, NewGroupCheck))
         SetOverrideEmailCheck(Me, CType(ctlB, uctGroupCheck))
 
-        ctlA = txtOverrideEmailValue
+        ctlA = OverrideEmailTextBox
         ctlB = CType(ReadOverrideEmailValue(Me), Control)
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         ntxtOverrideEmailValue = CType(ctlB, NewTextBox)
-        txtOverrideEmailValue = CType(ctlA, TextBox)
+        OverrideEmailTextBox = CType(ctlA, TextBox)
 
         ctlB = CType(GetChkOverrideLimitHoursSet2(Me), Control)
         ctlA = CType(GetOverrideLimitHoursSetCheckBox(Me), Control)
@@ -576,7 +576,7 @@ Partial Public Class frmNewLookStaffEdit_API
         ctlB = CType(ReadOverrideHideOnClockListValue(Me), Control)
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         nchkOverrideHideOnClockListValue = CType(ctlB, NewCheckBox)
-        chkOverrideHideOnClockListValue = CType(ctlA, CheckBox)
+        OverrideHideOnClockListCheck = CType(ctlA, CheckBox)
 
         ctlB = CType(GetSelectDeselectAllDocumentsCheck(Me), Control)
         ctlA = nckSelectDeselectAllDocuments

@@ -396,7 +396,7 @@ Partial Public Class frmNewLookStaffEdit_API
     End Function
 
     Friend Shared Function GetHideFromNonAdminCheckBox2(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookStaffEdit_API).HideFromNonAdminCheck
+        Return DirectCast(target, frmNewLookStaffEdit_API).OverrideHideFromNonAdminCheck
     End Function
 
     Friend Shared Function GetHideOnClockListCheck2(ByVal target As Object) As Object
@@ -788,7 +788,7 @@ Partial Public Class frmNewLookStaffEdit_API
     End Function
 
     Friend Shared Function GetTabLocations2(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookStaffEdit_API).tabLocations
+        Return DirectCast(target, frmNewLookStaffEdit_API).npaTABSLoc
     End Function
 
     Friend Shared Function GetTabPages2(ByVal target As Object) As Object
@@ -1590,6 +1590,306 @@ Partial Public Class frmNewLookStaffEdit_API
 
     Friend Shared Function IndexOfSite(ByVal sites As Object, ByVal siteName As Object) As Integer
         Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
+    End Function
+
+    Friend Shared Sub ApplyFormLayout(ByVal form As Object)
+        Helpers2.SkinModule.SkinFormAndFitScreen(DirectCast(form, Form), True)
+    End Sub
+
+    Friend Shared Function CheckAllowedPayrollOrHR(ByVal access As Object) As Boolean
+        Return DirectCast(access, clAccess).AllowedPayrollOrHR()
+    End Function
+
+    Friend Shared Function FocusPayrollOrHRError(ByVal target As Object) As Boolean
+        Return DirectCast(target, frmNewLookStaffEdit_API).PayrollOrHRErrorFocus()
+    End Function
+
+    Friend Shared Function CheckUpdateOk(ByVal parent As Object, ByVal fullSiteName As String, ByVal fullName As String, ByVal creating As Boolean) As Object
+        Return DirectCast(parent, frmStaffEdit_API.iParent).ExtCheckUpdateOK(fullSiteName, fullName, creating)
+    End Function
+
+    Friend Shared Function ConcatStrings13(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+        Return CStr(first) & CStr(second) & CStr(third) & CStr(fourth)
+    End Function
+
+    Friend Shared Sub FocusNewTextBox(ByVal target As Object)
+        DirectCast(target, Control).Focus()
+    End Sub
+
+    Friend Shared Sub SelectControl(ByVal target As Object)
+        DirectCast(target, Control).Select()
+    End Sub
+
+    Friend Shared Function GetObjectValueCopy(ByVal value As Object) As Object
+        Return System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(value)
+    End Function
+
+    Friend Shared Function GetCell(ByVal grid As Object, ByVal colIndex As Integer, ByVal rowIndex As Integer) As Object
+        Return DirectCast(grid, uctGrid)(colIndex, rowIndex)
+    End Function
+
+    Friend Shared Function GetUsrRow(ByVal grid As Object, ByVal rowIndex As Integer) As Object
+        Return DirectCast(grid, uctGrid).usrRows(rowIndex)
+    End Function
+
+    Friend Shared Function GetControlByName(ByVal controls As Object, ByVal name As String) As Object
+        Return DirectCast(controls, Control.ControlCollection)(name)
+    End Function
+
+    Friend Shared Function GetFullSiteName10(ByVal settings As Object, ByVal siteName As String) As Object
+        Return DirectCast(settings, clGarviDexSettings).GetFullSiteName(siteName)
+    End Function
+
+    Friend Shared Function GetSiteItemCount(ByVal usage As Object) As Integer
+        Return DirectCast(usage, StaffUtilsv2_0.modAPIStaffv2_0.SiteUsage).Count
+    End Function
+
+    Friend Shared Function GetSiteUsageAt(ByVal usage As Object, ByVal index As Integer) As Object
+        Return DirectCast(usage, StaffUtilsv2_0.modAPIStaffv2_0.SiteUsage)(index)
+    End Function
+
+    Friend Shared Function GetSiteUsageDetailCount(ByVal details As Object) As Integer
+        Return DirectCast(details, ICollection).Count
+    End Function
+
+    Friend Shared Function GetTimesheetStartDates(ByVal item As Object) As Object
+        Return DirectCast(item, StaffUtilsv2_0.modAPIStaffv2_0.SiteUsage.Item).GetTimesheetStartDatesString
+    End Function
+
+    Friend Shared Function GetPaysheetStartDates(ByVal item As Object) As Object
+        Return DirectCast(item, StaffUtilsv2_0.modAPIStaffv2_0.SiteUsage.Item).GetPaysheetStartDatesString
+    End Function
+
+    Friend Shared Function GetWeekday2(ByVal value As Date, ByVal firstDay As FirstDayOfWeek) As Integer
+        Return Weekday(value, firstDay)
+    End Function
+
+    Friend Shared Function GroupUsesWeeklySalary(ByVal group As Object) As Boolean
+        Return DirectCast(group, clGroups.clGroup).UsesWeeklySalary()
+    End Function
+
+    Friend Shared Function GroupUsesFortnightlySalary(ByVal group As Object) As Boolean
+        Return DirectCast(group, clGroups.clGroup).UsesFortnightlySalary()
+    End Function
+
+    Friend Shared Function IndexOfLevel(ByVal levels As Object, ByVal name As String, ByVal payGroup As String, ByVal batch As String) As Integer
+        Return DirectCast(levels, clPayLevels).IndexOf(name, payGroup, batch)
+    End Function
+
+    Friend Shared Function IsLicensed() As Boolean
+        Return RosterRules2.StaffRosterHelpers.UsesLocations()
+    End Function
+
+    Friend Shared Function IsNotEqual(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Boolean
+        Return Microsoft.VisualBasic.CompilerServices.Operators.CompareString(CStr(left), CStr(right), textCompare) <> 0
+    End Function
+
+    Friend Shared Function TabPagesContain(ByVal pages As Object, ByVal page As Object) As Boolean
+        Return DirectCast(pages, TabControl.TabPageCollection).Contains(DirectCast(page, TabPage))
+    End Function
+
+    Friend Shared Function ToEntryArray(ByVal items As Object) As Object
+        Return DirectCast(items, List(Of LookupItem)).ToArray()
+    End Function
+
+    Friend Shared Function GetMainScrollPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).scrMain
+    End Function
+
+    Friend Shared Function GetPaymentLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nlpPayment
+    End Function
+
+    Friend Shared Function GetAllowDeductGroupBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ngrAllowDeduct
+    End Function
+
+    Friend Shared Sub SetNewAllowGridView(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).ngrAllowDeduct = DirectCast(value, NewDataGridView)
+    End Sub
+
+    Friend Shared Function GetAddQualificationButton2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nbtAddQual
+    End Function
+
+    Friend Shared Sub SetNewRemoveQualificationButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nbtDelQual = DirectCast(value, NewButton)
+    End Sub
+
+    Friend Shared Function GetAvgWeeklyHoursUpDown(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).updAvgWeeklyHrs
+    End Function
+
+    Friend Shared Sub SetAvgWeeklyHoursUpDown(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).updAvgWeeklyHrs = DirectCast(value, NumericUpDown)
+    End Sub
+
+    Friend Shared Sub SetNewAvgWeeklyHoursUpDown(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nupdAvgWeeklyHrs = DirectCast(value, NewNumericUpDown)
+    End Sub
+
+    Friend Shared Function GetBalanceAsAtDate(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ndtBalanceAsAt
+    End Function
+
+    Friend Shared Function GetCopyTemplateWeekButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nbtCopyTemplWeek
+    End Function
+
+    Friend Shared Sub SetNewCopyFromAnotherWeekButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nbtCopyTemplWeek = DirectCast(value, NewButton)
+    End Sub
+
+    Friend Shared Sub SetNewCopyTemplateEmployeeButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nbtCopyTemplEmp = DirectCast(value, NewButton)
+    End Sub
+
+    Friend Shared Function GetDateOfBirthPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).dteDOB
+    End Function
+
+    Friend Shared Sub SetDateOfBirthPicker(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).dteDOB = DirectCast(value, uctDate)
+    End Sub
+
+    Friend Shared Function GetDobDate(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ndtDOB
+    End Function
+
+    Friend Shared Sub SetNewDateOfBirthPicker(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).ndtDOB = DirectCast(value, NewuctDate)
+    End Sub
+
+    Friend Shared Function GetStartDatePicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ndtStartDate
+    End Function
+
+    Friend Shared Sub SetNewStartDatePicker(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).ndtStartDate = DirectCast(value, NewuctDate)
+    End Sub
+
+    Friend Shared Function GetMobileNewGroupCheck(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ngcMobileNew
+    End Function
+
+    Friend Shared Sub SetNewMobileAppGroupCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).ngcMobileNew = DirectCast(value, NewGroupCheck)
+    End Sub
+
+    Friend Shared Sub SetNewMobileUsernameBox(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).ntbMobileOldUsername = DirectCast(value, NewTextBox)
+    End Sub
+
+    Friend Shared Sub SetNewMobileEmailButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nbtMobileOldSendEmail = DirectCast(value, NewButton)
+    End Sub
+
+    Friend Shared Sub SetNewSendMobileAppEmailButton(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nbtMobileNewSendEmail = DirectCast(value, NewButton)
+    End Sub
+
+    Friend Shared Function GetNoTfnAdvisedDatePicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).dtpNoTFNAdvised
+    End Function
+
+    Friend Shared Function GetNonLeaveStripsPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).pnlNLLeaveStrips
+    End Function
+
+    Friend Shared Function GetOverrideMobileTextBox2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtOverrideMobileValue
+    End Function
+
+    Friend Shared Sub SetOverrideMobileCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).chkOverrideMobileSet = DirectCast(value, uctGroupCheck)
+    End Sub
+
+    Friend Shared Sub SetOverrideEmailCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).chkOverrideEmailSet = DirectCast(value, uctGroupCheck)
+    End Sub
+
+    Friend Shared Sub SetOverrideLimitHoursCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).chkOverrideLimitHoursSet = DirectCast(value, uctGroupCheck)
+    End Sub
+
+    Friend Shared Sub SetOverrideMinHoursCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).chkOverrideMinHoursSet = DirectCast(value, uctGroupCheck)
+    End Sub
+
+    Friend Shared Sub SetOverrideMinHoursValueBox(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).updOverrideMinHoursValue = DirectCast(value, NumericUpDown)
+    End Sub
+
+    Friend Shared Sub SetOverrideHideOnClockListCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).chkOverrideHideOnClockListSet = DirectCast(value, uctGroupCheck)
+    End Sub
+
+    Friend Shared Sub SetMinRosteredHoursCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).chkMinRosteredHrs = DirectCast(value, uctGroupCheck)
+    End Sub
+
+    Friend Shared Sub SetNewFlareStatusCombo(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).ncbFlareEmploymentBasis = DirectCast(value, NewCombo)
+    End Sub
+
+    Friend Shared Sub SetNewHideOnTimesheetCheck(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nckNotToPayroll = DirectCast(value, NewCheckBox)
+    End Sub
+
+    Friend Shared Sub SetNewOtherStoresListView(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nlvAlsoWorksAt = DirectCast(value, NewListView)
+    End Sub
+
+    Friend Shared Function GetShiftPerWeekLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).nlchkShiftPerWeek
+    End Function
+
+    Friend Shared Sub SetShiftPerWeekBox(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).ShiftPerWeekUpDown = DirectCast(value, NumericUpDown)
+    End Sub
+
+    Friend Shared Sub SetNewContractedHoursBox(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, frmNewLookStaffEdit_API).nupdContractedHours = DirectCast(value, NewNumericUpDown)
+    End Sub
+
+    Friend Shared Function GetSplitUpDown0(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).updSplit_0
+    End Function
+
+    Friend Shared Function GetSplitUpDown1(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).updSplit_1
+    End Function
+
+    Friend Shared Function GetSplitUpDown2(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).updSplit_2
+    End Function
+
+    Friend Shared Function GetTabsLocationBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtTABSLoc
+    End Function
+
+    Friend Shared Function GetTabsLocationTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).ntbTABSLoc
+    End Function
+
+    Friend Shared Function ReadTabsLocationPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).pnlTABSLoc
+    End Function
+
+    Friend Shared Function ReadUpdHrsBefore(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).updHrsBefOT
+    End Function
+
+    Friend Shared Function ReadFundUsIorEsaText(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtFundUSIorESA
+    End Function
+
+    Friend Shared Function ReadMemberNo(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).txtMemberNo
+    End Function
+
+    Friend Shared Function ReadSmsCheckbox(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookStaffEdit_API).chkSMSF
     End Function
 End Class
 End Namespace

@@ -136,7 +136,7 @@ Partial Public Class frmNewLookTimesheet_API
         ai.AllocateAllPaidShiftsToPayMinutes(Me, modSession.Username, _comodFiles.StaffAPI, StartDate, True, CType(OpenTimesheetWindow(Me, StartDate, True), Timesheet), Nothing, grpcol, False, Not LoadFortnightlyTimesheet(_comodFiles.GarviDex, StartDate, EndDate), CustAward, False, False, True)
 
         ' Rows are collated only after allocation, so they show the allocated pay minutes.
-        DisplayCollatedRows(AwardUtilsv2_0.modAPIAwardCollatedRowv2_0.GetCollatedTimesheetRows(_timesheet), False)
+        BuildSubmitGrid(AwardUtilsv2_0.modAPIAwardCollatedRowv2_0.GetCollatedTimesheetRows(_timesheet), False)
 
     End Sub
 

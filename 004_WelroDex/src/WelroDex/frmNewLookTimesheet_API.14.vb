@@ -158,7 +158,7 @@ Partial Public Class frmNewLookTimesheet_API
 			If .retCancelled Then
 				Return
 			Else
-				Call PopulateGrid(.retCollatedTimesheetRows, False)
+				Call BuildSubmitGrid(.retCollatedTimesheetRows, False)
 			End If
 		End With
 	End Sub

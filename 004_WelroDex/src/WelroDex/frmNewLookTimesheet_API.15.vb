@@ -303,7 +303,7 @@ Partial Public Class frmNewLookTimesheet_API
             ' repopulated.
             _comodFiles.LocOpts.Time.HideEmptyRows = IsCheckBoxChecked(Me.nckHideEmptyRows)
             WriteLocalOptions(Me)
-            PopulateTimesheetGrid(AwardUtilsv2_0.modAPIAwardCollatedRowv2_0.GetCollatedTimesheetRows(Me._timesheet), False)
+            BuildSubmitGrid(AwardUtilsv2_0.modAPIAwardCollatedRowv2_0.GetCollatedTimesheetRows(Me._timesheet), False)
 
         End Using
 

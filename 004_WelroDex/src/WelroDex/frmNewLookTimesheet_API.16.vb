@@ -89,7 +89,7 @@ Partial Public Class frmNewLookTimesheet_API
             _comodFiles.LocOpts.Time.HideManualCols = nckHideManualCols.Checked
             WriteLocalOptions(Me)
 
-            LoadCollatedRows(GetCollatedTimesheetRows(_timesheet), False)
+            BuildSubmitGrid(GetCollatedTimesheetRows(_timesheet), False)
         End Using
     End Sub
 
@@ -109,7 +109,7 @@ Partial Public Class frmNewLookTimesheet_API
             End If
 
             ' Reloaded rows are editable only when the form is not read-only.
-            LoadCollatedRows(GetCollatedTimesheetRows(_timesheet), Not _isReadOnly)
+            BuildSubmitGrid(GetCollatedTimesheetRows(_timesheet), Not _isReadOnly)
         End Using
     End Sub
 

@@ -113,7 +113,7 @@ Partial Public Class frmNewLookTimesheet_API
 		nckHideEmptyCols.Checked = _comodFiles.LocOpts.Time.HideEmptyCols
 		nckHideManualCols.Checked = _comodFiles.LocOpts.Time.HideManualCols
 
-		SubmitDone(nswExceptions, False)
+		BuildSubmitGrid(nswExceptions, False)
 		pnlMain.Visible = False
 		pnlPreSubmit.Visible = True
 		ngrSubmit.Visible = True

@@ -52,7 +52,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         ' adding to old totals.
         rowdata.ClearPayMinutes()
 
-        Dim PayGroupID As String = CStr(CompareStrings(Cloud.Session.modSession.Username, rowdata.StaffCode))
+        Dim PayGroupID As String = CStr(RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, rowdata.StaffCode))
 
         Dim lastColumnIndex As Integer = _payGroup.Columns.Count - 1
 

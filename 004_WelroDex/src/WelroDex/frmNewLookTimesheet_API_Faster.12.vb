@@ -212,7 +212,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
                                                     "",
                                                     False)
 
-        ' The department print handler is attached before the dialog is shown and run again after
+        ' The department print handler is attached before the dialog is shown and detached after
         ' it closes.
         ExecuteAction(frm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(AddressOf _comodMain.RosterPrintDepartments))
         ShowDialogOn(frm, Me)

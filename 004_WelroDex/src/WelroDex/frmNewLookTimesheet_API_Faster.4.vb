@@ -45,7 +45,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         ' Read-only weeks skip every prompt and save; the days are still populated so the week can
         ' be viewed, then the editor is locked.
         If Me._isReadOnly Then
-            PopulateDays(iDays, False, False)
+            ShowEndOfDay(iDays, False, False)
             SetEndOfDayReadOnly(Me._timesheetSource, True, StringTable.StringTable.GetMessageText(865946))
             Exit Sub
         End If
@@ -97,7 +97,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 
         ' Days are repopulated only after the unsaved-changes prompt, so edits are saved or
         ' dropped before the view changes.
-        PopulateDays(iDays, False, False)
+        ShowEndOfDay(iDays, False, False)
         ' The lock button is only updated when a source exists.
         If Me._timesheetSource Is Nothing Then
             Exit Sub

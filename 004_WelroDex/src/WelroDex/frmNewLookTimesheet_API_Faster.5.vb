@@ -176,7 +176,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         ElseIf _isReadOnly Then
             _departments = Departments
 
-            ShowTimesheetDay(scrDays.SelectedIndex, False, False)
+            ShowEndOfDay(scrDays.SelectedIndex, False, False)
 
             If _timesheetSource IsNot Nothing Then
                 _timesheetSource.SetReadOnly(True, StringTable.GetMessageText(865946))
@@ -222,7 +222,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
             _comodMain.rstUndoRedo.Reset()
             _departments = Departments
 
-            ShowTimesheetDay(scrDays.SelectedIndex, False, False)
+            ShowEndOfDay(scrDays.SelectedIndex, False, False)
 
             If _timesheetSource IsNot Nothing Then
                 _timesheetSource.msDepartmentFilter = _departments

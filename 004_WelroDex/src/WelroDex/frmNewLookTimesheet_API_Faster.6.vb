@@ -78,7 +78,7 @@ Namespace WelroDex
                             UpdateDepartmentSelection(False, False)
                             Exit Sub
                         End If
-                        If Not PrepareSubmission() Then
+                        If Not ValidateInData() Then
                             ShowParentOptions(True, False)
                             UpdateDepartmentSelection(False, False)
                             Exit Sub
@@ -108,7 +108,7 @@ Namespace WelroDex
                     End If
                 End If
 
-                If Not PrepareSubmission() Then
+                If Not ValidateInData() Then
                     ShowParentOptions(True, False)
                     UpdateDepartmentSelection(False, False)
                     Exit Sub

@@ -378,5 +378,233 @@ Partial Public Class frmNewLookTimesheet_API_Faster
     Friend Shared Sub SetChanged(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, EndOfDayView.EndOfDayTimesheetForm).Changed = value
     End Sub
+
+    Friend Shared Sub AddProgressHandler(ByVal interpreter As Object, ByVal handler As AwardUtilsv2_0.modAPIAwardv2_0.Interpreter.ProgressChangedEventHandler)
+        AddHandler DirectCast(interpreter, AwardUtilsv2_0.modAPIAwardv2_0.Interpreter).ProgressChanged, handler
+    End Sub
+
+    Friend Shared Sub RemoveProgressHandler(ByVal interpreter As Object, ByVal handler As AwardUtilsv2_0.modAPIAwardv2_0.Interpreter.ProgressChangedEventHandler)
+        RemoveHandler DirectCast(interpreter, AwardUtilsv2_0.modAPIAwardv2_0.Interpreter).ProgressChanged, handler
+    End Sub
+
+    Friend Shared Sub ApplyEditState(ByVal source As Object, ByVal flipClockTimes As Boolean)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).SetFlipClockTimes(flipClockTimes)
+    End Sub
+
+    Friend Shared Sub ApplyEditorOption(ByVal source As Object, ByVal value As frmEndOfDay_API.enumOptions)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).ApplyOption(value)
+    End Sub
+
+    Friend Shared Sub ClearEditorRow(ByVal source As Object)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).OnResetClicked()
+    End Sub
+
+    Friend Shared Function CountEditorRows(ByVal source As Object) As Integer
+        Return DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).GetDayIndexBase()
+    End Function
+
+    Friend Shared Function HasEditorFlag(ByVal source As Object, ByVal dayIndex As Integer) As Boolean
+        Return DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).GetDayConfirmed(dayIndex)
+    End Function
+
+    Friend Shared Sub SetEditorFlagAt(ByVal source As Object, ByVal dayIndex As Integer, ByVal value As Boolean)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).SetDayConfirmed(dayIndex, value)
+    End Sub
+
+    Friend Shared Function HasRowFlag(ByVal source As Object, ByVal dayIndex As Integer) As Boolean
+        Return DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).IsDayLocked(dayIndex)
+    End Function
+
+    Friend Shared Function HasColumnNamed(ByVal source As Object, ByVal dayIndex As Integer, ByVal department As String) As Boolean
+        Return DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).GetDayConfirmedForDepartment(dayIndex, department)
+    End Function
+
+    Friend Shared Function IsEditorChanged(ByVal source As Object) As Boolean
+        Return DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).Changed
+    End Function
+
+    Friend Shared Sub SetEndOfDayReadOnly(ByVal source As Object, ByVal value As Boolean, ByVal text As Object)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).SetReadOnly(value, CStr(text))
+    End Sub
+
+    Friend Shared Sub SetNotesReadOnlyFlag(ByVal source As Object, ByVal value As Boolean)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).SetNotesReadonly(value)
+    End Sub
+
+    Friend Shared Sub ResetEditor(ByVal source As Object)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).AssignNLControls()
+    End Sub
+
+    Friend Shared Sub SetEditorDate(ByVal source As Object, ByVal fromEndOfDay As Boolean, ByVal dayDate As Date)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).ProcessDay(fromEndOfDay, dayDate)
+    End Sub
+
+    Friend Shared Sub UnblockEndOfDayRefresh(ByVal source As Object, ByVal andThenRefresh As Boolean, ByVal fillCostSubmitted As Boolean)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).UnblockCallsToRefreshMe(andThenRefresh, fillCostSubmitted)
+    End Sub
+
+    Friend Shared Sub RefreshBrandTheme(ByVal source As Object)
+        DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).SetBrandThemes()
+    End Sub
+
+    Friend Shared Function GetNotesText(ByVal source As Object) As Object
+        Return DirectCast(source, EndOfDayView.EndOfDayTimesheetForm).GetTimesheet()
+    End Function
+
+    Friend Shared Sub BeginBusyState(ByVal overlay As Object)
+        DirectCast(overlay, AppSettings.ControlHelpers.WaitingOverlay).ClearImage()
+    End Sub
+
+    Friend Shared Sub EndBusyState(ByVal overlay As Object)
+        DirectCast(overlay, AppSettings.ControlHelpers.WaitingOverlay).ShowWaitingImage()
+    End Sub
+
+    Friend Shared Function ConvertClockTimesForWeek(ByVal clockTimes As Object, ByVal weekStartDate As Date) As clClockTimes
+        Return ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(DirectCast(clockTimes, ObsaTo.Core.ClockTimes), weekStartDate)
+    End Function
+
+    Friend Shared Function CountCollatedRows(ByVal keys As Object) As Integer
+        Return DirectCast(keys, ICollection).Count
+    End Function
+
+    Friend Shared Function CountColumns(ByVal columns As Object) As Integer
+        Return DirectCast(columns, ICollection).Count
+    End Function
+
+    Friend Shared Function CountDates(ByVal dates As Object) As Integer
+        Return DirectCast(dates, ICollection).Count
+    End Function
+
+    Friend Shared Sub ExecuteAction(ByVal printForm As Object, ByVal handler As DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler)
+        AddHandler DirectCast(printForm, DepartmentPrinting.PrintOptionsForm).PrintRequested, handler
+    End Sub
+
+    Friend Shared Sub RunSecondaryAction(ByVal printForm As Object, ByVal handler As DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler)
+        RemoveHandler DirectCast(printForm, DepartmentPrinting.PrintOptionsForm).PrintRequested, handler
+    End Sub
+
+    Friend Shared Function GetCalcButton(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).npbCalc
+    End Function
+
+    Friend Shared Function GetCellAt(ByVal cells As Object, ByVal index As Integer) As Object
+        Return DirectCast(cells, DataGridViewCellCollection)(index)
+    End Function
+
+    Friend Shared Function GetColumnNameOrAlias(ByVal column As Object) As String
+        Return DirectCast(column, clGroups.clColumn).NameOrAlias()
+    End Function
+
+    ''' <summary>
+    ''' The method that called this one, for audit text that names the action.
+    ''' </summary>
+    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Friend Shared Function GetCurrentMethod() As System.Reflection.MethodBase
+        Return New System.Diagnostics.StackFrame(1).GetMethod()
+    End Function
+
+    Friend Shared Function GetFirstNewLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).NewLabel1
+    End Function
+
+    Friend Shared Function GetSummaryPanel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).Panel2
+    End Function
+
+    Friend Shared Function GetScreenDays(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookTimesheet_API_Faster).scrDays
+    End Function
+
+    Friend Shared Function GetPayGroupFor(ByVal staff As Object, ByVal staffCode As String, ByVal payGroup As Object) As Object
+        Return _comodMain.GetPayGroup(DirectCast(staff, clStaff), staffCode, DirectCast(payGroup, clGroups.clPayGroup))
+    End Function
+
+    Friend Shared Function GetStaffCodeOf(ByVal item As Object) As Object
+        Return DirectCast(item, ObsaTo.Core.StaffListItem).Code
+    End Function
+
+    Friend Shared Function HasNoPublicHolidays(ByVal payGroup As Object) As Boolean
+        Return DirectCast(payGroup, clGroups.clPayGroup).NoPubHols()
+    End Function
+
+    Friend Shared Function IfValue(ByVal condition As Boolean, ByVal whenTrue As Object, ByVal whenFalse As Object) As Object
+        Return If(condition, whenTrue, whenFalse)
+    End Function
+
+    Friend Shared Function ToDoubleValue(ByVal value As Object) As Double
+        Return CDbl(value)
+    End Function
+
+    ''' <summary>
+    ''' True when the day at dayIndex from the timesheet's start date is confirmed.
+    ''' </summary>
+    Friend Shared Function IsDayConfirmed(ByVal timesheet As Object, ByVal dayIndex As Integer) As Boolean
+        Dim sheet As ObsaTo.Core.Timesheet = DirectCast(timesheet, ObsaTo.Core.Timesheet)
+        Return sheet.Days(sheet.StartDate.AddDays(dayIndex)).IsConfirmed
+    End Function
+
+    Friend Shared Function IsValidCode(ByVal siteCode As Object) As Boolean
+        Return RosterSerialisation.RosterBridge.IsSupported(CStr(siteCode))
+    End Function
+
+    Friend Shared Function LoadTimesheetForDate(ByVal form As Object, ByVal periodDate As Date, ByVal emptyOnFailure As Boolean) As Object
+        Return App.RosterHelpers.GetSubmittedForPrinting(DirectCast(form, Form), periodDate, emptyOnFailure)
+    End Function
+
+    Friend Shared Function ShowFormCentered(ByVal form As Object, ByVal periodDate As Date, ByVal emptyOnFailure As Boolean) As ObsaTo.Core.Timesheet
+        Return App.RosterHelpers.GetTimesheetForDate(DirectCast(form, Form), periodDate, emptyOnFailure)
+    End Function
+
+    Friend Shared Function MergeStaffClockTimes(ByVal staff As Object, ByVal clockTimes As Object, ByVal toMerge As Object) As clClockTimes
+        Return _comodMain.MergeClockTimes(DirectCast(staff, clStaff), DirectCast(clockTimes, clClockTimes), DirectCast(toMerge, clClockTimes))
+    End Function
+
+    Friend Shared Sub PrintRoster(ByVal submitted As Object, ByVal startDate As Date, ByVal staff As Object, ByVal payGroup As Object, ByVal printData As Object, ByVal secondPrintData As Object)
+        _comodMain.RosterPrintData(DirectCast(submitted, clSubmitted), startDate, DirectCast(staff, clStaff), DirectCast(payGroup, clGroups.clPayGroup), DirectCast(printData, clPrintData), DirectCast(secondPrintData, clPrintData))
+    End Sub
+
+    Friend Shared Sub RaiseNeedsClose(ByVal handler As Object)
+        DirectCast(handler, frmNewLookTimesheet_API.INewLookTimesheet.NeedsCloseEventHandler).Invoke()
+    End Sub
+
+    Friend Shared Sub RefreshView(ByVal target As Object)
+        DirectCast(target, Control).Refresh()
+    End Sub
+
+    Friend Shared Sub SetComboItem(ByVal target As Object, ByVal index As Integer, ByVal role As ClientControls.ButtonListPanel.ButtonRole)
+        DirectCast(target, ClientControls.ButtonListPanel).SetItemRole(index, role)
+    End Sub
+
+    Friend Shared Sub SetSelectorIndex(ByVal target As Object, ByVal index As Integer)
+        DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex = index
+    End Sub
+
+    Friend Shared Sub SetMainOption(ByVal mainForm As Object, ByVal forceShow As Boolean, ByVal value As Boolean)
+        DirectCast(mainForm, frmNewLookMain)(forceShow) = value
+    End Sub
+
+    Friend Shared Function ShouldShowOnTimesheet(ByVal staff As Object, ByVal staffCode As String, ByVal forReportOnly As Boolean) As Boolean
+        Return _comodMain.ShowOnTimesheet(DirectCast(staff, clStaff), staffCode, forReportOnly)
+    End Function
+
+    Friend Shared Function StringsEqual(ByVal left As Object, ByVal right As Object) As Boolean
+        Return CStr(left) = CStr(right)
+    End Function
+
+    Friend Shared Function SubtractDates(ByVal later As Date, ByVal earlier As Date) As TimeSpan
+        Return later.Subtract(earlier)
+    End Function
+
+    Friend Shared Function ToNewPayGroupFormat(ByVal payGroup As Object) As Object
+        Return PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(DirectCast(payGroup, clGroups.clPayGroup))
+    End Function
+
+    Friend Shared Function ToOldPayGroupFormat(ByVal payGroup As Object) As clGroups.clPayGroup
+        Return PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertToOldPayGroupFormat(DirectCast(payGroup, ObsaTo.Core.PayGroup))
+    End Function
+
+    Friend Shared Function ConcatStrings(ByVal parts As String()) As Object
+        Return String.Concat(parts)
+    End Function
 End Class
 End Namespace

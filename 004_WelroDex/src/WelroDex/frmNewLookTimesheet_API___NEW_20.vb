@@ -22,7 +22,7 @@ Partial Public Class frmNewLookTimesheet_API
 
 			_comodFiles.LocOpts.Time.HideEmptyCols = Me.nckHideEmptyCols.Checked
 			WriteLocalOptions(Me)
-			ShowCollatedRows(GetCollatedTimesheetRows(Me._timesheet), False)
+			BuildSubmitGrid(GetCollatedTimesheetRows(Me._timesheet), False)
 		End Using
 
 	End Sub

@@ -17,7 +17,7 @@ Namespace WelroDex
             ' tick are checked again and can be shown.
             lastCol = grd.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
             For col = 3 To lastCol
-                If VwjT5IfhMQ(grd.Columns(col).Name) Then
+                If IsColumnVisible(grd.Columns(col).Name) Then
                     allZero = True
                     lastRow = grd.Rows.Count - 1
                     For row = 0 To lastRow

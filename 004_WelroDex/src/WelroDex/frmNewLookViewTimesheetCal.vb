@@ -180,11 +180,11 @@ Partial Public Class frmNewLookViewTimesheetCal
     End Function
 
     Friend Shared Function GetStep0Panel3(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookViewTimesheetCal).npnlStep0
+        Return DirectCast(target, frmNewLookViewTimesheetCal).pnlStep0
     End Function
 
     Friend Shared Function GetStep2Panel2(ByVal target As Object) As Object
-        Return DirectCast(target, frmNewLookViewTimesheetCal).npnlStep2
+        Return DirectCast(target, frmNewLookViewTimesheetCal).pnlStep2
     End Function
 
     Friend Shared Function GetStoresListView2(ByVal target As Object) As Object
@@ -324,11 +324,11 @@ Partial Public Class frmNewLookViewTimesheetCal
     End Sub
 
     Friend Shared Sub SetStep0Panel2(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, frmNewLookViewTimesheetCal).npnlStep0 = DirectCast(value, Panel)
+        DirectCast(target, frmNewLookViewTimesheetCal).pnlStep0 = DirectCast(value, Panel)
     End Sub
 
     Friend Shared Sub SetStep1Panel(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, frmNewLookViewTimesheetCal).npnlStep1 = DirectCast(value, Panel)
+        DirectCast(target, frmNewLookViewTimesheetCal).pnlStep1 = DirectCast(value, Panel)
     End Sub
 
     Friend Shared Sub SetStep2Panel2(ByVal target As Object, ByVal value As Object)
@@ -336,11 +336,11 @@ Partial Public Class frmNewLookViewTimesheetCal
     End Sub
 
     Friend Shared Sub SetStep2Panel3(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, frmNewLookViewTimesheetCal).npnlStep2 = DirectCast(value, Panel)
+        DirectCast(target, frmNewLookViewTimesheetCal).pnlStep2 = DirectCast(value, Panel)
     End Sub
 
     Friend Shared Sub SetStep3Panel2(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, frmNewLookViewTimesheetCal).npnlStep3 = DirectCast(value, Panel)
+        DirectCast(target, frmNewLookViewTimesheetCal).pnlStep3 = DirectCast(value, Panel)
     End Sub
 
     Friend Shared Sub SetStoresListView2(ByVal target As Object, ByVal value As Object)
@@ -370,5 +370,49 @@ Partial Public Class frmNewLookViewTimesheetCal
     Friend Shared Sub SetBoundsRect(ByVal target As Object, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
         DirectCast(target, Control).SetBounds(x, y, width, height)
     End Sub
+
+    Friend Shared Function GetNewStep2Panel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookViewTimesheetCal).npnlStep2
+    End Function
+
+    Friend Shared Function GetNewStep3Panel(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookViewTimesheetCal).npnlStep3
+    End Function
+
+    Friend Shared Function GetDateToPicker(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookViewTimesheetCal).dtpTo
+    End Function
+
+    Friend Shared Function GetWeek1Grid(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookViewTimesheetCal).OneWeekGrid
+    End Function
+
+    Friend Shared Function GetTabsScroller(ByVal target As Object) As Object
+        Return DirectCast(target, frmNewLookViewTimesheetCal).scrTabs
+    End Function
+
+    Friend Shared Function GetSelectedItemValue(ByVal target As Object) As Object
+        Return DirectCast(target, ClientControls.ButtonListPanel).SelectedItem
+    End Function
+
+    Friend Shared Sub InvalidateSurface(ByVal target As Object)
+        DirectCast(target, Control).Invalidate()
+    End Sub
+
+    Friend Shared Sub UpdateSurface(ByVal target As Object)
+        DirectCast(target, Control).Update()
+    End Sub
+
+    Friend Shared Sub UpdateControl2(ByVal target As Object)
+        DirectCast(target, Control).Update()
+    End Sub
+
+    Friend Shared Sub SaveFormLocation(ByVal form As Object)
+        _comodSerialise.WriteLocOpts(DirectCast(form, Form))
+    End Sub
+
+    Friend Shared Function ctEntryIndex(ByVal entries As Object, ByVal staffCode As String) As Integer
+        Return DirectCast(entries, clClockTimes.clEntries).IndexOf(staffCode)
+    End Function
 End Class
 End Namespace

@@ -423,7 +423,7 @@ Public Class frmOptAllowancePopup
         Dim lastctl As Control
 
         ' Rebuilt on every filter change, so it starts from an empty panel.
-        ControlTools.ControlLayout.Apply(pnlprompts)
+        ControlTools.ControlLayout.SuspendDrawing(pnlprompts)
 
         pnlprompts.Controls.Clear()
 

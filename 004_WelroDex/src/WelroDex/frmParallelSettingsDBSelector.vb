@@ -24,6 +24,13 @@ Partial Public Class frmParallelSettingsDBSelector
 
     End Sub
 
+    ''' <summary>
+    ''' Skins the dialog as the program's other forms are on load.
+    ''' </summary>
+    Private Sub frmParallelSettingsDBSelector_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
+    End Sub
+
     Private Sub SettingsDBSelector_MultiAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMYOBSettings.Click
 
         ' Yes stands for the first (serial) button and No for the second, whatever captions the

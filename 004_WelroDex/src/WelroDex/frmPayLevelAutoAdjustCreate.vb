@@ -27,6 +27,12 @@ Public Class frmPayLevelAutoAdjustCreate
         Me.QualificationIndex = QualificationIndex
     End Sub
 
+    Public Sub New(ByVal QualificationIndex As Integer, ByRef Qualification As clQualifications)
+        InitializeComponent()
+
+        Initialise(QualificationIndex, Qualification)
+    End Sub
+
     Public Sub New(ByVal QualificationIndex As Integer, ByRef Qualification As clQualifications, ByVal SetTo As String, ByVal MonthToChange As Integer, ByVal EditIndex As Integer)
         InitializeComponent()
 

@@ -107,7 +107,7 @@ Namespace WelroDex
 
             wkarray = TimesheetUtilsv2_0.modAPITimesheetv2_0.GetEightWeekOrFourWeekOr2WeekBaseTS_NEW(BridaToAPIv2_0,
                 p,
-                processTimesheet.LastPeriodArchiveDate,
+                processTimesheet.EndDate,
                 False,
                 GarviDex.ThisLocationIsPayrollBureau,
                 siteName,
@@ -116,7 +116,7 @@ Namespace WelroDex
                 "",
                 "")
 
-            customAward = processTimesheet.ApplyCustomisedAward(CustomisedAwardBatches.Items("").CustomisedAward)
+            customAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(processTimesheet, CustomisedAwardBatches.Items("").CustomisedAward)
 
             timeD.AllocateAllPaidShiftsToPayMinutes(Me, siteName, staffvw, p, True,
                                                     recentTimesheet, Nothing, wkarray, False, recentTimesheetLoad, customAward, False, False, False)

@@ -154,7 +154,7 @@ Partial Public Class frmPayroll_API
                         ' The file name is built from the output path, the cleaned name and the
                         ' ending date. The previous file for the same store and date is removed
                         ' before the export writes a new one.
-                        Combinedir = LocOpts.Control.TSOutputPath & LookupString(17466) & RemoveInvalidFileNameChars(CombineName) & LookupString(4832) & Format(dtpEndingOn.Value, LookupString(12760)) & LookupString(126218)
+                        Combinedir = LocOpts.Control.TSOutputPath & LookupString(17466) & RemoveInvalidFileNameChars(CombineName) & LookupString(4832) & Strings.Format(dtpEndingOn.Value, LookupString(12760)) & LookupString(126218)
 
                         If My.Computer.FileSystem.FileExists(Combinedir) Then
                             My.Computer.FileSystem.DeleteFile(Combinedir)

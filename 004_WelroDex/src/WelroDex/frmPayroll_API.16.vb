@@ -200,7 +200,7 @@ Namespace WelroDex
                                 ' order matters: the file of the site whose settings are to be
                                 ' stored, the main site for a separately paid site, is opened
                                 ' first.
-                                If StartupHelpers.StartupTasks.ConnectToSite(Me, id.Server + StringTable.StringTable.GetMessageText(210402), Paths.Item(id.Server + StringTable.StringTable.GetMessageText(210402), id.SiteName), id.SiteName, id.Password, False) = False Then
+                                If StartupHelpers.StartupTasks.ConnectToSite(Me, id.Server + StringTable.StringTable.GetMessageText(210402), Paths.Root(id.Server + StringTable.StringTable.GetMessageText(210402), id.SiteName), id.SiteName, id.Password, False) = False Then
                                     UnlockForm(Me, True, False)
                                     Exit Sub
                                 End If
@@ -297,7 +297,7 @@ Namespace WelroDex
                 ' export below.
                 If p.ReallocatedHours Then
                     ' update timesheet file with original timesheet
-                    If StartupHelpers.StartupTasks.ConnectToSite(Me, p.MainServer + StringTable.StringTable.GetMessageText(210402), Paths.Item(p.MainServer + StringTable.StringTable.GetMessageText(210402), p.MainSiteName), p.MainSiteName, p.MainPassword, False) = False Then
+                    If StartupHelpers.StartupTasks.ConnectToSite(Me, p.MainServer + StringTable.StringTable.GetMessageText(210402), Paths.Root(p.MainServer + StringTable.StringTable.GetMessageText(210402), p.MainSiteName), p.MainSiteName, p.MainPassword, False) = False Then
                         'Timesheet has been saved, but payroll not exported.
                         SavePayrollItems(PayrollItems, True, True)
                         ' A failed read saves the items and stops before any file is written for
@@ -845,7 +845,7 @@ Namespace WelroDex
                             ' Neither this nor ReadDepartments reports failure to the loop, so a
                             ' site whose file cannot be read is still exported with whatever
                             ' departments are already loaded.
-                            StartupHelpers.StartupTasks.ConnectToSite(Me, si.Server + StringTable.StringTable.GetMessageText(210402), Paths.Item(si.Server + StringTable.StringTable.GetMessageText(210402), si.SiteName), si.SiteName, si.Password, False)
+                            StartupHelpers.StartupTasks.ConnectToSite(Me, si.Server + StringTable.StringTable.GetMessageText(210402), Paths.Root(si.Server + StringTable.StringTable.GetMessageText(210402), si.SiteName), si.SiteName, si.Password, False)
                             _comodSerialise.ReadDepartments(Me, False, False, True)
 
                             si = Nothing

@@ -8,6 +8,9 @@ Partial Public Class frmPayroll_API
 
     Partial Protected Class PayRateDifferences
 
+        Public Sub New()
+        End Sub
+
         ''' <summary>
         ''' Stores each argument unchanged; null names and equal rates are accepted.
         ''' </summary>

@@ -32,7 +32,7 @@ Partial Public Class frmPayroll_API
             'We consider mainsite and subsite to be ORIGINAL and PAYROLL respectively
             Dim blnDrawn = False
             For i As Integer = 0 To stsListOriginals.Count - 1
-                Dim sts As ObsaTo.Core.TimesheetStatus = stsListOriginals(i)
+                Dim sts As ObsaTo.Core.TimesheetStatusDetail = stsListOriginals(i)
 
                 If sts.Client <> checkName Then Continue For
 
@@ -45,7 +45,7 @@ Partial Public Class frmPayroll_API
             ' This runs after the originals loop, so a submitted payroll timesheet turns the store
             ' blue even if it was already green.
             For i As Integer = 0 To stsListPayrolls.Count - 1
-                Dim sts As ObsaTo.Core.TimesheetStatus = stsListPayrolls(i)
+                Dim sts As ObsaTo.Core.TimesheetStatusDetail = stsListPayrolls(i)
 
                 If sts.Client <> checkName Then Continue For
 

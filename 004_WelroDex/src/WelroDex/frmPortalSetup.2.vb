@@ -12,7 +12,7 @@ Partial Public Class frmPortalSetup
     Protected WithEvents Label101 As System.Windows.Forms.Label
     Protected WithEvents chkSendNotificationToEmp As System.Windows.Forms.CheckBox
 
-    Private Sub FormLoad(sender As Object, e As EventArgs)
+    Private Sub FormLoad(sender As Object, e As EventArgs) Handles Me.Load
         Dim cmbCombo As ComboBox
         Dim collTimeZoneInfos As System.Collections.ObjectModel.ReadOnlyCollection(Of TimeZoneInfo)
         Dim iCounter As Integer

@@ -128,14 +128,14 @@ Partial Public Class frmPortalSetup
         End If
     End Sub
 
-    Private Sub SelectFirstTab(sender As Object, e As EventArgs)
+    Private Sub SelectFirstTab(sender As Object, e As EventArgs) Handles butFirst.Click
         _activeTab = Nothing
         If okToChangeActiveIndex() Then
             tbsPortalSetup.SelectedIndex = 0
         End If
     End Sub
 
-    Private Sub GoToPreviousTab(sender As Object, e As EventArgs)
+    Private Sub GoToPreviousTab(sender As Object, e As EventArgs) Handles butBack.Click
         _activeTab = Nothing
         ' Leaving the review tab refreshes the counts first.
         If tbsPortalSetup.SelectedTab Is tabReview Then
@@ -148,7 +148,7 @@ Partial Public Class frmPortalSetup
         End If
     End Sub
 
-    Private Sub GoToNextTab(sender As Object, e As EventArgs)
+    Private Sub GoToNextTab(sender As Object, e As EventArgs) Handles butNext.Click
         _activeTab = Nothing
         If tbsPortalSetup.SelectedTab Is tabReview Then
             ShowCounts()
@@ -158,7 +158,11 @@ Partial Public Class frmPortalSetup
         End If
     End Sub
 
-    Private Sub GoToLastTab(sender As Object, e As EventArgs)
+    Private Sub butCancel_Click(sender As Object, e As EventArgs) Handles butCancel.Click
+        Close()
+    End Sub
+
+    Private Sub GoToLastTab(sender As Object, e As EventArgs) Handles butLast.Click
         _activeTab = Nothing
         ' On the finished tab, this button closes the form.
         If tbsPortalSetup.SelectedTab Is tabFinished Then

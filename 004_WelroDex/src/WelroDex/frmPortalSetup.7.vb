@@ -34,13 +34,13 @@ Partial Public Class frmPortalSetup
     ''' <summary>
     ''' Lets them see individual department's counts in their Roster without the actual individual names
     ''' </summary>
-    Private Sub chkShowOtherCounts_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkShowOtherCounts_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkShowOtherCounts.CheckedChanged
         ' Checking counts clears names. ClearOtherNamesSelection does the reverse, so at most one
         ' of the pair stays checked.
         If chkShowOtherCounts.Checked Then chkShowOtherNames.Checked = False
     End Sub
 
-    Private Sub rdYesStaffNotes_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdYesStaffNotes_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdYesStaffNotes.CheckedChanged
         SetControlVisible(GetStaffNotesPanel(Me), rdYesStaffNotes.Checked)
     End Sub
 
@@ -95,7 +95,7 @@ Partial Public Class frmPortalSetup
         Me.ShowSiteInfoConfirmation()
     End Sub
 
-    Private Sub SaveInfoClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SaveInfoClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSaveInfo.Click
         Me.SaveInfo()
     End Sub
 

@@ -2,7 +2,7 @@ Namespace WelroDex
 Partial Public Class frmPortalSetup
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleNavigationClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleNavigationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbsPortalSetup.SelectedIndexChanged
 
         Dim t As TabControl
 

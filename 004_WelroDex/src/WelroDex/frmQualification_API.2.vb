@@ -33,16 +33,16 @@ Partial Public Class frmQualification_API
                         ' Cells are written to the last row, which is the row added for this
                         ' employee above. This relies on usrRows.Add appending the new row at the
                         ' end.
-                        grdEmployee.usrCell(iCol, grdEmployee.usrRows.Count - 1).Value = RosterRules2.StaffRosterHelpers.InQualification(eSite, eEmployee.Code, sQualification)
+                        grdEmployee.usrCells(iCol, grdEmployee.usrRows.Count - 1).Value = RosterRules2.StaffRosterHelpers.InQualification(eSite, eEmployee.Code, sQualification)
                         Qual = RosterRules2.StaffRosterHelpers.GetQualifications(eSite, eEmployee.Code)(sQualification)
 
                         ' An unset date leaves its cell as it was rather than clearing it.
                         If Qual.Attained.Set = True Then
-                            grdEmployee.usrCell(iCol + 1, grdEmployee.usrRows.Count - 1).Value = Qual.Attained.Value
+                            grdEmployee.usrCells(iCol + 1, grdEmployee.usrRows.Count - 1).Value = Qual.Attained.Value
                         End If
 
                         If Qual.Expiry.Set = True Then
-                            grdEmployee.usrCell(iCol + 2, grdEmployee.usrRows.Count - 1).Value = Qual.Expiry.Value
+                            grdEmployee.usrCells(iCol + 2, grdEmployee.usrRows.Count - 1).Value = Qual.Expiry.Value
                         End If
 
                         ' Records which qualifications this site has filled, so the other-site
@@ -59,7 +59,7 @@ Partial Public Class frmQualification_API
 
         ' Other sites are read only when chkCentral is ticked and this location is a payroll
         ' bureau.
-        If chkCentral.Checked Then
+        If chkCentralControl.Checked Then
             If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                 For PCounter = 0 To eEmployee.Sites.Count - 1
                     ' The current site was already handled above.
@@ -71,15 +71,15 @@ Partial Public Class frmQualification_API
                                 For iEmpCol = 1 To grdEmployee.usrColumns.Count - 1 Step 3
                                     If _payDetails2.Qualifications.ContainsKey(sData) Then
                                         If grdEmployee.usrColumns(iEmpCol).Tag = sData Then
-                                            grdEmployee.usrCell(iEmpCol, grdEmployee.usrRows.Count - 1).Value = RosterRules2.StaffRosterHelpers.InQualification(CStr(eEmployee.Sites(PCounter)), eEmployee.Code, sData)
+                                            grdEmployee.usrCells(iEmpCol, grdEmployee.usrRows.Count - 1).Value = RosterRules2.StaffRosterHelpers.InQualification(CStr(eEmployee.Sites(PCounter)), eEmployee.Code, sData)
                                             newData = RosterRules2.StaffRosterHelpers.GetQualifications(CStr(eEmployee.Sites(PCounter)), eEmployee.Code)(sData)
 
                                             If newData.Attained.Set = True Then
-                                                grdEmployee.usrCell(iEmpCol + 1, grdEmployee.usrRows.Count - 1).Value = newData.Attained.Value
+                                                grdEmployee.usrCells(iEmpCol + 1, grdEmployee.usrRows.Count - 1).Value = newData.Attained.Value
                                             End If
 
                                             If newData.Expiry.Set = True Then
-                                                grdEmployee.usrCell(iEmpCol + 2, grdEmployee.usrRows.Count - 1).Value = newData.Expiry.Value
+                                                grdEmployee.usrCells(iEmpCol + 2, grdEmployee.usrRows.Count - 1).Value = newData.Expiry.Value
                                             End If
 
                                             ' Once a qualification is filled from one site, any
@@ -152,7 +152,7 @@ Partial Public Class frmQualification_API
         grdQualifications.usrSelectedRows(0).Cells(0).Value = fUpdate.txtQualification.Text
         grdQualifications.usrSelectedRows(0).Cells(1).Value = fUpdate.chkRequireRenewal.Checked
         grdQualifications.usrSelectedRows(0).Cells(2).Value = fUpdate.chkShowNotification(False)
-        grdQualifications.usrSelectedRows(0).Cells(3).Value = fUpdate.nudNotificationMonths.Value
+        grdQualifications.usrSelectedRows(0).Cells(3).Value = fUpdate.updNotificationMonths.Value
 
         For i = 0 To grdQualifications.usrRows.Count - 1
             ' Cell 0 of the selected row already holds the new name here, so rows are matched on

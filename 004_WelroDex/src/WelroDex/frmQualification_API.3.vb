@@ -98,8 +98,8 @@ Partial Public Class frmQualification_API
         If GarviDex.ThisLocationIsPayrollBureau = True Then
             ' With no site chosen, or a name that is not found, nothing is saved and the form
             ' stays open.
-            If Dropdown1.SelectedIndex = -1 Then Exit Sub
-            ind = GarviDex.Sites.GetSiteInfoFromName(CStr(Dropdown1.SelectedItem))
+            If cboSite.SelectedIndex = -1 Then Exit Sub
+            ind = GarviDex.Sites.IndexOfFullSiteName(CStr(cboSite.SelectedItem))
             If ind = -1 Then Exit Sub
             SiteName = GarviDex.Sites(ind).SiteName
         Else

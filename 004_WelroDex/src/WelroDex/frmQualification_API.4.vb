@@ -84,7 +84,7 @@ Partial Public Class frmQualification_API
             ' from the earlier save.
             ClearQualifications(RosterRules2.StaffRosterHelpers.GetQualifications(siteName, CStr(grdEmployee.usrRows(rowIndex).Tag)))
 
-            staffIndex = _comodFiles.StaffAPI.FindEmployee(CStr(grdEmployee.usrRows(rowIndex).Tag), False)
+            staffIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(_comodFiles.StaffAPI, CStr(grdEmployee.usrRows(rowIndex).Tag), False)
             sites = New APIUnorderedUniqueList(Of String)
 
             ' FindEmployee gives -1 when the employee is not found. The site list then stays empty

@@ -40,7 +40,7 @@ Partial Public Class frmQualification_API
             For cIndex = 0 To grdQualifications.usrRows.Count - 1
                 ' Any row whose first cell equals the key is coloured, not only the row added just
                 ' above.
-                If grdQualifications.usrCell(0, cIndex).Value = _payDetails2.Qualifications.Keys(k) Then
+                If grdQualifications.usrCells(0, cIndex).Value = _payDetails2.Qualifications.Keys(k) Then
                     grdQualifications.usrRows(cIndex).BackColour = fCol
                     grdQualifications.usrRows(cIndex).ForeColour = fBka
                 End If
@@ -56,7 +56,7 @@ Partial Public Class frmQualification_API
         For r As Integer = 0 To _comodFiles.StaffAPI.Items.Count - 1
 
             'centrally controlled at the bureau - only staff of this site
-            If chkControlledByCentral.Checked AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
+            If chkCentralControl.Checked AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                 ' Only staff whose first listed site matches TermSite are kept; staff with no
                 ' sites are skipped, and any other sites they hold are not checked.
                 If _comodFiles.StaffAPI.Items(r).Sites.Count <= 0 Then Continue For
@@ -72,12 +72,12 @@ Partial Public Class frmQualification_API
         Next
 
         'centrally controlled - lock the grid away from the bureau
-        If _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau AndAlso chkControlledByCentral.Checked Then
+        If _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau AndAlso chkCentralControl.Checked Then
             ' This runs after every row has been filled, so each cell of each added row, in every
             ' column, is made read-only.
             For kRowIndex As Integer = 0 To grdEmployee.usrRows.Count - 1
                 For kColIndex As Integer = 0 To grdEmployee.usrColumns.Count - 1
-                    grdEmployee.usrCell(kColIndex, kRowIndex).ReadOnly = True
+                    grdEmployee.usrCells(kColIndex, kRowIndex).ReadOnly = True
                 Next
             Next
         End If
@@ -103,9 +103,9 @@ Partial Public Class frmQualification_API
         'show
         If _QualCreate.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             'add to row template
-            EditName = _comodFiles.Qualification.CheckAddQualificationCode("", _QualCreate.txtQualification.Text) 'to add to the grid
+            EditName = _comodFiles.Qualification.CheckAddCode("", _QualCreate.txtQualification.Text) 'to add to the grid
 
-            grdQualifications.usrRows.Add(EditName, _QualCreate.bForeColor, _QualCreate.bBackColor, {_QualCreate.txtQualification.Text, _QualCreate.chkRequiresRenewal.Checked, _QualCreate.chkShowNotification(False), _QualCreate.nudNotificationMonths.Value})
+            grdQualifications.usrRows.Add(EditName, _QualCreate.bForeColor, _QualCreate.bBackColor, {_QualCreate.txtQualification.Text, _QualCreate.chkRequireRenewal.Checked, _QualCreate.chkShowNotification(False), _QualCreate.updNotificationMonths.Value})
 
             'add to the grid template
             grdEmployee.usrColumns.Add(120, _QualCreate.txtQualification.Text, uctGrid.enumType.CHECKBOX, False, EditName, Nothing)
@@ -117,14 +117,14 @@ Partial Public Class frmQualification_API
             'colour the rows of this qualification
             For ix = 0 To grdQualifications.usrRows.Count - 1
                 ' At the payroll bureau, rows keep their default colours.
-                If grdQualifications.usrCell(0, ix).Value = _QualCreate.txtQualification.Text AndAlso Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
+                If grdQualifications.usrCells(0, ix).Value = _QualCreate.txtQualification.Text AndAlso Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                     grdQualifications.usrRows(ix).BackColour = _QualCreate.bBackColor
                     grdQualifications.usrRows(ix).ForeColour = _QualCreate.bForeColor
                 End If
             Next
 
             'select the new qualification
-            grdQualifications.usrCell(0, grdQualifications.usrRows.Count - 1).Selected = True
+            grdQualifications.usrCells(0, grdQualifications.usrRows.Count - 1).Selected = True
 
             ' The new row is selected first, so only the new qualification's columns stay visible.
             RefreshEmployeeGrid()
@@ -135,8 +135,8 @@ Partial Public Class frmQualification_API
     Private Sub UpdateControlAccess(ByVal sender As Object, ByVal RowIndex As Integer, ByVal ColIndex As Integer)
 
         'centrally controlled - no delete away from the bureau
-        btnDeleteQualification.Enabled = Not _payDetails2.QualsControlledByCentral OrElse _comodFiles.GarviDex.ThisLocationIsPayrollBureau
-        btnEditQualification.Enabled = True
+        btnDelete.Enabled = Not _payDetails2.QualsControlledByCentral OrElse _comodFiles.GarviDex.ThisLocationIsPayrollBureau
+        btnEdit.Enabled = True
 
         RefreshEmployeeGrid()
 

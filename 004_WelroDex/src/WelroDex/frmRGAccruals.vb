@@ -116,5 +116,40 @@ Partial Public Class frmRGAccruals
     Friend Shared Function GetCurrentDateTime() As Date
         Return Global.App.RosterHelpers.GetCurrentTime()
     End Function
+
+    Friend Shared Function GetStaffSelectionControl(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGStaffSelection).ucchkSelStaff
+    End Function
+
+    Friend Shared Function AdjustSiteFilesForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).AdjustForDummysites_FromCentralised(value)
+    End Function
+
+    Friend Shared Function ShouldRestrictDepartments(ByVal siteFiles As Object) As Boolean
+        Return DirectCast(siteFiles, clsSiteFiles).RestrictDepartments()
+    End Function
+
+    Friend Shared Sub ResetColumns2(ByVal target As Object)
+        DirectCast(target, clGRidActions).ResetCols()
+    End Sub
+
+    Friend Shared Sub ClearColumnProperties(ByVal target As Object)
+        DirectCast(target, clUnSortedList(Of String, clGRidActions.ClColumnProperties)).Clear()
+    End Sub
+
+    ' The report's messages: MSG0012 asks for at least one site (the string table's text for it).
+    Private NotInheritable Class Reports_Initials
+        Friend Shared ReadOnly Property MSG0012 As String
+            Get
+                Return CStr(StringTable.StringTable.GetMessageText(576556))
+            End Get
+        End Property
+    End Class
+
+    Private ReadOnly Property Report_Name As String
+        Get
+            Return ReportTitle
+        End Get
+    End Property
 End Class
 End Namespace

@@ -158,7 +158,7 @@ Partial Public Class frmRGBaseReport
             ' The handler is detached so that setting SelectedIndex back does not re-enter this
             ' method, and it is attached again afterwards.
             RemoveHandler Me.C1TabControl.SelectedIndexChanged, AddressOf OnTabSelectionChanged
-            If IsValidTabIndex(Me.LastTabindex) Then
+            If ValidTabInfo(Me.LastTabindex) Then
                 Me.LastTabindex = Me.C1TabControl.SelectedIndex
             Else
                 Me.C1TabControl.SelectedIndex = Me.LastTabindex

@@ -204,6 +204,55 @@ Partial Public Class frmRGBaseReport
     Friend Function GetHideSitesTimer() As Windows.Forms.Timer
         Return HideSitesTimer
     End Function
+
+    ''' <summary>
+    ''' The report's message ids have no text table here: the id itself is the message.
+    ''' </summary>
+    Private Shared Function Translate(ByVal MessageId As String) As String
+        Return MessageId
+    End Function
+
+    Friend Shared Function GetSplitPanelBackColour() As Color
+        Return SystemColors.Control
+    End Function
+
+    ''' <summary>
+    ''' The colour a tool strip button's image treats as transparent: the designer's default.
+    ''' </summary>
+    Friend Shared Function GetImageTransparentColour() As Color
+        Return Color.Magenta
+    End Function
+
+    ''' <summary>
+    ''' Drops the reference that was passed in.
+    ''' </summary>
+    Friend Shared Sub ReleaseObject(ByRef target As Object)
+        target = Nothing
+    End Sub
+
+    Friend Shared Sub ResetGridVisualStyle(ByVal target As Object)
+        DirectCast(target, C1.Win.C1FlexGrid.C1FlexGrid).ResetVisualStyle()
+    End Sub
+
+    Friend Sub ApplyControlHelper(ByVal target As Object)
+        NewLookControl(DirectCast(target, Control))
+    End Sub
+
+    Friend Shared Function AreAllDepartmentsAccessible(ByVal target As Object) As Boolean
+        Return DirectCast(target, clAccess).AllDepartmentsAccessible()
+    End Function
+
+    Friend Shared Sub AddWizardStep2(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, clReportInfo).WizardSteps.Add(DirectCast(value, clReportInfo.clWizardStep))
+    End Sub
+
+    Friend Shared Function GetTypeName(ByVal target As Object) As String
+        Return target.GetType().Name
+    End Function
+
+    Friend Shared Sub ResetColumns(ByVal target As Object)
+        DirectCast(target, clGRidActions).ResetCols()
+    End Sub
 End Class
 
 End Namespace

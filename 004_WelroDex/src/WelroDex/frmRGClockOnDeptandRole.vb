@@ -290,6 +290,31 @@ Partial Public Class frmRGClockOnDeptandRole
     Friend Shared Function QuoteString(ByVal utils As Object, ByVal value As Object) As Object
         Return DirectCast(utils, Global.WelroDex.Utils).Squote(CStr(value))
     End Function
+
+    Friend Shared Sub EnablePeriodSelection(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, frmRGDateRangeOrPeriodSelection).ShowPeriodSel = value
+    End Sub
+
+    ' The site's account is loaded before its files are read; False when it cannot be.
+    Friend Shared Function get_site_ratecodes(ByVal siteCode As Object) As Boolean
+        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+    End Function
+
+    Friend Shared Function IsValidText(ByVal siteCode As Object) As Boolean
+        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+    End Function
+
+    Friend Shared Function CallAdjustForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).AdjustForDummysites_FromCentralised(value)
+    End Function
+
+    Friend Shared Function ShouldRestrictDepartments(ByVal siteFiles As Object) As Boolean
+        Return DirectCast(siteFiles, clsSiteFiles).RestrictDepartments()
+    End Function
+
+    Friend Shared Sub InvokeClockTimesLoad(ByVal target As Object, ByVal siteCode As Object, ByVal siteFiles As Object)
+        DirectCast(target, frmRGClockOnDeptandRole).GetDataFromClockTimes(CStr(siteCode), DirectCast(siteFiles, clsSiteFiles))
+    End Sub
 End Class
 
 End Namespace

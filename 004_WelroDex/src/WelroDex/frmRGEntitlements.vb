@@ -80,7 +80,7 @@ Partial Public Class clsFormWrappers
                 End If
 
                 ' Entitlements come from the version of the site's pay groups active now.
-                Dim entitlements As List(Of clGroups.clEntitle) = CType(ConvertPayGroupToOldFormat(PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(_comodMain.Clone(Of ObsaTo.Core.PayGroups)(thisInfo.Site_PayGroups(Me)), Now)), clGroups.clPayGroup).GroupEntitlements(StaffItem.PayGroup, True)
+                Dim entitlements As List(Of clGroups.clEntitle) = CType(PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertToOldPayGroupFormat(PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(_comodMain.Clone(Of ObsaTo.Core.PayGroups)(thisInfo.Site_PayGroups(Me)), Now)), clGroups.clPayGroup).GroupEntitlements(StaffItem.PayGroup, True)
 
                 If entitlements.Count <> 0 Then
                     Dim count As Integer

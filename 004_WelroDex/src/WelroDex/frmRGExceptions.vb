@@ -128,5 +128,26 @@ Partial Public Class frmRGExceptions
     Friend Shared Sub SetFilterRow4(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
+
+    ' Dollar figures need one of the financial permissions (the same test enables the box).
+    Friend Shared Function IsFeatureEnabled() As Boolean
+        Return _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) OrElse _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)
+    End Function
+
+    Friend Shared Function IsAllowedName(ByVal siteCode As Object) As Boolean
+        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+    End Function
+
+    Friend Shared Function GetSiteNameText(ByVal siteFiles As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).SiteName()
+    End Function
+
+    Friend Shared Function GetSitePayGroups(ByVal siteFiles As Object, ByVal ownerForm As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_PayGroups(DirectCast(ownerForm, Form))
+    End Function
+
+    Friend Shared Function IsDepartmentsRestricted(ByVal siteFiles As Object) As Boolean
+        Return DirectCast(siteFiles, clsSiteFiles).RestrictDepartments()
+    End Function
 End Class
 End Namespace

@@ -133,5 +133,45 @@ Partial Public Class frmRGLeaveReport
     Friend Shared Function IsRadioButtonChecked(ByVal target As Object) As Boolean
         Return DirectCast(target, RadioButton).Checked
     End Function
+
+    Friend Shared Function GetStaffItem(ByVal staffList As Object, ByVal staffCode As Object, ByVal IncludeTerminated As Boolean) As Integer
+        Return StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(DirectCast(staffList, ObsaTo.Core.StaffList), CStr(staffCode), IncludeTerminated)
+    End Function
+
+    Friend Shared Function ValidateStringInput(ByVal siteCode As Object) As Boolean
+        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+    End Function
+
+    Friend Shared Function GetSitePayGroups(ByVal siteFiles As Object, ByVal ownerForm As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_PayGroups(DirectCast(ownerForm, Form))
+    End Function
+
+    Friend Shared Function GetSiteUserSettings(ByVal siteFiles As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_UserSettings()
+    End Function
+
+    Friend Shared Function AdjustForCentralisedDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).AdjustForDummysites_FromCentralised(value)
+    End Function
+
+    Friend Shared Function CheckDepartmentRestriction(ByVal siteFiles As Object) As Boolean
+        Return DirectCast(siteFiles, clsSiteFiles).RestrictDepartments()
+    End Function
+
+    Friend Shared Function AreAllDepartmentsAccessible6(ByVal siteFiles As Object) As Boolean
+        Return DirectCast(siteFiles, clsSiteFiles).AllDepartmentsAccessible()
+    End Function
+
+    Friend Shared Sub ClearGroupList(ByVal target As Object)
+        DirectCast(target, SortedList(Of String, clGroups)).Clear()
+    End Sub
+
+    Friend Shared Sub ClearStringListMap(ByVal target As Object)
+        DirectCast(target, SortedList(Of String, List(Of String))).Clear()
+    End Sub
+
+    Friend Shared Function GetGroupAtPeriod(ByVal groups As Object, ByVal PeriodStartDate As Date) As Object
+        Return DirectCast(groups, clGroups).GetPayGroupAt(PeriodStartDate)
+    End Function
 End Class
 End Namespace

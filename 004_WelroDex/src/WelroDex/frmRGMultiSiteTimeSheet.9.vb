@@ -334,5 +334,74 @@ Partial Public Class frmRGMultiSiteTimeSheet
     Friend Shared Sub SetSinglePeriodSelect(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, frmRGDateRangeOrPeriodSelection).SinglePeriodSelect = value
     End Sub
+
+    Friend Shared Function GetSiteListControl(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).ucbyTS
+    End Function
+
+    ' The back colour of the highlighted (fixed) heading cells.
+    Friend Shared Function GetHighlightColor() As Color
+        Return SystemColors.Info
+    End Function
+
+    Friend Shared Function GetSitePayGroups(ByVal siteFiles As Object, ByVal ownerForm As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_PayGroups(DirectCast(ownerForm, Form))
+    End Function
+
+    Friend Shared Function BuildRosterPayGroups(ByVal roster As Object, ByVal payGroups As Object) As Object
+        Return CompilerShims.RosterHelpers.FindPayGroupForDate(DirectCast(roster, ObsaTo.Core.Roster), DirectCast(payGroups, ObsaTo.Core.PayGroups))
+    End Function
+
+    Friend Shared Function BuildSiteTimesheet(ByVal ownerForm As Object, ByVal siteFiles As Object, ByVal StartDate As Date, ByVal EndDate As Date) As Object
+        Return CompilerShims.RosterHelpers.FindTimesheetForPeriod(DirectCast(ownerForm, Form), DirectCast(siteFiles, clsSiteFiles), StartDate, EndDate)
+    End Function
+
+    Friend Shared Function GenerateTimesheetReport(ByVal ownerForm As Object, ByVal siteCode As Object, ByVal timesheet As Object, ByVal roster As Object, ByVal staff As Object, ByVal payGroup As Object, ByVal useConfirmedDays As Boolean) As Object
+        Return CompilerShims.RosterHelpers.BuildTimesheet(DirectCast(ownerForm, Form), CStr(siteCode), DirectCast(timesheet, ObsaTo.Core.Timesheet), DirectCast(roster, ObsaTo.Core.Roster), DirectCast(staff, ObsaTo.Core.StaffList), DirectCast(payGroup, ObsaTo.Core.PayGroup), useConfirmedDays)
+    End Function
+
+    Friend Shared Function GetActivePayGroups(ByVal payGroups As Object, ByVal AtPeriodStartDate As Date) As Object
+        Return PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(DirectCast(payGroups, ObsaTo.Core.PayGroups), AtPeriodStartDate)
+    End Function
+
+    Friend Shared Function IsSiteNameValid(ByVal siteCode As Object) As Boolean
+        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+    End Function
+
+    Friend Shared Function GetSitePayLevels(ByVal siteFiles As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_Pay_Levels_V1()
+    End Function
+
+    Friend Shared Function GetSitePayLevelAutoAdjustments(ByVal siteFiles As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_Pay_Level_Auto_Adjustments_V1()
+    End Function
+
+    ' The table layout options MakeDataTable reads are not on this form: each is an unticked box,
+    ' so the table is the one for people on one page with shift detail.
+    Friend WithEvents cbxNewPage As New CheckBox
+    Friend WithEvents chkDisplayAsTotals As New CheckBox
+    Friend WithEvents chkShowAll As New CheckBox
+    Friend WithEvents optDisplayWageRate As New RadioButton
+    Friend WithEvents chkWagesOnly As New CheckBox
+    Friend WithEvents chkRequiredLevel As New CheckBox
+
+    ' Set while the table is built for the printed summary sheet (phone numbers, no shift columns).
+    Public Property PrintingCheatSheet As Boolean
+
+    ' The names of MakeDataTable's columns.
+    Private Const sSuperSiteID As String = "Super Site ID"
+    Private Const sSuperSiteName As String = "Super Site Name"
+    Private Const sEmployeeID As String = "Employee ID"
+    Private Const sLastName As String = "Last Name"
+    Private Const sPerson As String = "Person"
+    Private Const sTotalWages As String = "Total Wages"
+    Private Const sTotalHours As String = "Total Hours"
+    Private Const sTotalUnits As String = "Total Units"
+    Private Const sWorkDate As String = "Work Date"
+    Private Const sDayofWeek As String = "Day of Week"
+    Private Const sTotalTime As String = "Total Time"
+    Private Const sExTime As String = "Ex Time"
+    Private Const sWageTotal As String = "Wage Total"
+    Private Const sRate As String = "Rate"
 End Class
 End Namespace

@@ -67,6 +67,12 @@ Public Class frmRGPayGroupSelection
 
     End Sub
 
+    ' Made with the state of UpdateNeeded it starts in.
+    Public Sub New(ByVal UpdateNeeded As Boolean)
+        Me.New()
+        Me.UpdateNeeded = UpdateNeeded
+    End Sub
+
     Private Sub SiteSelection_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub

@@ -31,7 +31,7 @@ Partial Public Class frmRGReallocatedHours
             For R = 0 To TotalGroups
                 TotalAllocations = Groups(R).Allocations.Count - 1
                 For C = 0 To TotalAllocations
-                    GetTotalWage = GetTotalWage + Groups(R).Allocations(C).GetWage(ColIndex)
+                    GetTotalWage = GetTotalWage + Groups(R).Allocations(C).GetAmount(ColIndex)
                 Next
             Next
         End Function
@@ -43,7 +43,7 @@ Partial Public Class frmRGReallocatedHours
         ''' </summary>
         Public Sub AddEntry(ByVal Site As String, ByVal SplitCode As String, ByVal WageHourlyRate As Integer, ByVal ColIndex As Integer, ByVal Hours As Single)
             Dim gclr As EntryGroup
-            Dim gcls As EmployeeAllocation
+            Dim gcls As EntryGroup.EmployeeAllocation
             Dim R As Integer
             Dim C As Integer
             For R = 0 To Groups.Count - 1
@@ -56,7 +56,7 @@ Partial Public Class frmRGReallocatedHours
                     Next
                     ' Site matched but SplitCode did not, so a new allocation is filled and added
                     ' to this group.
-                    gcls = New EmployeeAllocation
+                    gcls = New EntryGroup.EmployeeAllocation
                     gcls.EmployeeName = SplitCode
                     ForwardAllocate(gcls, WageHourlyRate, ColIndex, Hours)
                     Groups(R).Allocations.Add(gcls)
@@ -66,7 +66,7 @@ Partial Public Class frmRGReallocatedHours
             ' No group matched Site, so a new group is created holding one allocation.
             gclr = New EntryGroup
             gclr.GroupName = Site
-            gcls = New EmployeeAllocation
+            gcls = New EntryGroup.EmployeeAllocation
             gcls.EmployeeName = SplitCode
             ForwardAllocate(gcls, WageHourlyRate, ColIndex, Hours)
             gclr.Allocations.Add(gcls)

@@ -421,5 +421,82 @@ Partial Public Class frmRGReallocatedHours
     Friend Shared Sub SetFixedRows(ByVal rows As Object, ByVal value As Integer)
         DirectCast(rows, C1.Win.C1FlexGrid.RowCollection).Fixed = value
     End Sub
+
+    Friend Shared Sub ClearSiteFilesCache(ByVal target As Object)
+        DirectCast(target, SortedList(Of String, clsSiteFiles)).Clear()
+    End Sub
+
+    Friend Shared Sub SetRowsFixed(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, C1.Win.C1FlexGrid.RowCollection).Fixed = value
+    End Sub
+
+    Friend Shared Function GetUniqueItemCount(ByVal items As Object) As Integer
+        Return items.Count
+    End Function
+
+    Friend Shared Function IsNotEqual(ByVal first As Object, ByVal second As Object, ByVal TextCompare As Boolean) As Boolean
+        Return Microsoft.VisualBasic.CompilerServices.Operators.CompareString(CStr(first), CStr(second), TextCompare) <> 0
+    End Function
+
+    Friend Shared Function LateGetValue(ByVal Instance As Object, ByVal Type As Type, ByVal MemberName As String, ByVal Arguments As Object(), ByVal ArgumentNames As String(), ByVal TypeArguments As Type(), ByVal CopyBack As Boolean()) As Object
+        Return Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateGet(Instance, Type, MemberName, Arguments, ArgumentNames, TypeArguments, CopyBack)
+    End Function
+
+    Friend Shared Function GetColumnRateMultiplier(ByVal column As Object, ByVal award As Object) As Single
+        Return AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(DirectCast(column, ObsaTo.Core.PayGroup.Column), DirectCast(award, ObsaTo.Core.CustomisedAward))
+    End Function
+
+    Friend Shared Function GetColumnFixedRate(ByVal column As Object, ByVal award As Object) As Single
+        Return AwardUtilsv2_0.modAPIAwardv2_0.GetFixedRate(DirectCast(column, ObsaTo.Core.PayGroup.Column), DirectCast(award, ObsaTo.Core.CustomisedAward))
+    End Function
+
+    Friend Shared Function GetPayRateMultiplier(ByVal column As Object, ByVal award As Object) As Single
+        Return AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(DirectCast(column, ObsaTo.Core.PayGroup.Column), DirectCast(award, ObsaTo.Core.CustomisedAward))
+    End Function
+
+    Friend Shared Function BoolToString(ByVal value As Boolean) As Object
+        Return CStr(value)
+    End Function
+
+    Friend Shared Function GetSelectionEndDate(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).dtTsEndDate
+    End Function
+
+    ' The settings the report works on while it reads the sites.
+    Friend Shared Function GetSharedValue2() As Object
+        Return _comodFiles.GarviDex
+    End Function
+
+    Friend Shared Function GetGroupColumnCount(ByVal columns As Object) As Integer
+        Return columns.Count
+    End Function
+
+    Friend Shared Function UseSubmittedCustomisedAward(ByVal sheet As Object, ByVal award As Object) As Object
+        Return _comodMain.UseCustomisedAwardFromTimesheetOrServer(DirectCast(sheet, clSubmitted), DirectCast(award, ObsaTo.Core.CustomisedAward))
+    End Function
+
+    Friend Shared Function GetSubmittedColumnCount(ByVal columns As Object) As Integer
+        Return columns.Count
+    End Function
+
+    Friend Shared Function GetRawWage(ByVal item As Object) As Single
+        Return item.rawGetWage()
+    End Function
+
+    Friend Shared Function EscapeSqlString(ByVal utilities As Object, ByVal value As Object) As String
+        Return DirectCast(utilities, Utils).EscapeSql(CStr(value))
+    End Function
+
+    Friend Shared Function HasUserPerm(ByVal target As Object, ByVal permission As enumUserPerm) As Boolean
+        Return DirectCast(target, clAccess).Allowed(permission)
+    End Function
+
+    Friend Shared Function CheckUserAllowed(ByVal target As Object, ByVal permission As enumUserPerm) As Boolean
+        Return DirectCast(target, clAccess).Allowed(permission)
+    End Function
+
+    Friend Shared Sub ForwardAllocate(ByVal target As Object, ByVal JobCodeIndex As Integer, ByVal HoursToAdd As Integer, ByVal AmountToAdd As Single)
+        DirectCast(target, ReallocationContext.EntryGroup.EmployeeAllocation).AddAllocation(JobCodeIndex, HoursToAdd, AmountToAdd)
+    End Sub
 End Class
 End Namespace

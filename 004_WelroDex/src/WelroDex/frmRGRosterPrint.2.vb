@@ -31,7 +31,7 @@ Partial Public Class frmRGRosterPrint
         N = AddStep("Period", "Selection", 1, Nothing)
         AddCollectorToStep(N, _dateRangeSelection, DockStyle.Fill)
 
-        N = AddStep("Formatting", "Layout", 2, DefaultUserControl)
+        N = AddStep("Formatting", "Layout", 2, tpShowNames)
 
         N = AddStep("Staff", "Staff", 3, Nothing)
         AddCollectorToStep(N, _staffSelection, DockStyle.Fill)

@@ -318,7 +318,7 @@ Partial Public Class frmRGRosterPrint
             colIndex = ReportGrid.Cols.IndexOf(columnName)
             If colIndex >= 0 Then
                 columnName = ReportGrid.Cols(colIndex).Name
-                ReportGrid.Cols(colIndex).DataType = Type.GetTypeFromHandle(ReflectionHelpers.Resolver.GetTypeHandleByToken(16777375))
+                ReportGrid.Cols(colIndex).DataType = Type.GetTypeFromHandle(Generated.ModuleTokenResolver.GetTypeHandleByToken(16777375))
                 ReportGrid.Cols(colIndex).Format = StringResources2.StringTable.GetMessageText(17134)
             End If
         Next

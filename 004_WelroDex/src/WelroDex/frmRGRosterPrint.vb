@@ -295,5 +295,27 @@ Partial Public Class frmRGRosterPrint
     Friend Shared Function GetRosterStart(ByVal roster As Object) As Date
         Return DirectCast(roster, ObsaTo.Core.Roster).StartDate
     End Function
+
+    Friend Shared Sub RemoveFilterRow4(ByVal target As Object)
+        DirectCast(target, FlexGroupControl).RemoveFilterRow()
+    End Sub
+
+    Friend Shared Function IsValidText(ByVal siteCode As Object) As Boolean
+        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+    End Function
+
+    Friend Shared Function RestrictDepartments2(ByVal siteFiles As Object) As Boolean
+        Return DirectCast(siteFiles, clsSiteFiles).RestrictDepartments()
+    End Function
+
+    Friend Shared Function GetDeptColour(ByVal siteFiles As Object, ByVal department As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_Dept_Colour_V1(CStr(department))
+    End Function
+
+    ' The report's identity: the print-rosters report of the menu (R013).
+    Private NotInheritable Class CommonConstantsClass
+        Public Const STAFF_SUMMARY_REPORT_ID As String = "R013"
+        Public Const STAFF_SUMMARY_REPORT_DESC As String = "Print Rosters"
+    End Class
 End Class
 End Namespace

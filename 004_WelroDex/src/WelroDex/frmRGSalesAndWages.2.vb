@@ -31,7 +31,7 @@ Partial Public Class frmRGSalesAndWages
         AddCollectorToStep(StepNum, _dateRangeSelection, DockStyle.Fill)
         _dateRangeSelection.DatePeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Day
         AddHandler _siteListSelection.GridSelectionChanged, AddressOf SiteGridChanged
-        AddHandler GridLoaded, AddressOf awj
+        AddHandler GridLoaded, AddressOf FixWagePercentage
     End Sub
     '==============================================================================
     Public Sub FixWagePercentage()

@@ -21,7 +21,7 @@ Partial Public Class frmRGSalesAndWages
         Dim clmHeads As clGRidActions.ClColumnProperties
 
         bGotUnpaid = False
-        SportalTable = GetSportalData_V2()
+        SportalTable = GetDramerexData_V2()
 
         'some Cols to add together
         cols = (New String() {CStr(GetStringValue(580370)) & SalesProfitWord(), _
@@ -61,7 +61,7 @@ Partial Public Class frmRGSalesAndWages
 
             ' For period or weekly reports the key is formatted as a date. Otherwise the stored
             ' value is put into the filter unchanged.
-            If GetPeriodRadioButton(Me).Checked Or rdWeekly.Checked Then
+            If RdDaily.Checked Or rdWeekly.Checked Then
                 sFilter = sFilter & Global.StringTable.StringTable.GetMessageText(580972) & Format(CDate(row(GetStringValue(495742))), Global.StringTable.StringTable.GetMessageText(12760)) & CStr(GetStringValue(32296))
             Else
                 sFilter &= GetStringValue(581006) + row(GetStringValue(495742)) + GetStringValue(32296)

@@ -51,7 +51,7 @@ Partial Public Class frmRGSalesAndWages
                 ' Department mode needs departments in use, at least one department, the site
                 ' setting, and the checkbox all set.
                 Dim blnByDepartment As Boolean = oDepartments.Use AndAlso oDepartments.Items.Count > 0 AndAlso oSiteSettings.SiteLevelSalesByDepartment
-                blnByDepartment = blnByDepartment AndAlso chkByDepartment.Checked
+                blnByDepartment = blnByDepartment AndAlso chkSalesPerDept.Checked
 
                 Dim lstCostCentres As New List(Of String)
                 If blnByDepartment Then

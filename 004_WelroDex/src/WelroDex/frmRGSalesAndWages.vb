@@ -157,7 +157,7 @@ Partial Public Class frmRGSalesAndWages
         Me.Loading = True
         ReportID = _reportId
         Me.ReportTitle = _reportTitle
-        FormTools.FormHelpers.SkinFormAndFitScreen(Me, True)
+        Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
         Me.Loading = False
     End Sub
 
@@ -208,5 +208,33 @@ Partial Public Class frmRGSalesAndWages
     Friend Shared Sub SetFilterRow16(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
+
+    Friend Shared Sub InvokeGroupAction(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, Roster2.RosterRecord).SetShiftStart(value)
+    End Sub
+
+    Friend Shared Sub SendSalesAndBudgets(ByVal siteCode As Object, ByVal salesInfo As Object, ByVal DisableChangesToDataOnServer As Boolean)
+        modSportal.Send_SalesAndBudgetsToSportal(CStr(siteCode), salesInfo, DisableChangesToDataOnServer)
+    End Sub
+
+    Friend Shared Sub ResetColumnsAction(ByVal target As Object)
+        DirectCast(target, clGRidActions).ResetCols()
+    End Sub
+
+    Friend Shared Sub SetGroupsName(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, FlexGroupControl).Groups = CStr(value)
+    End Sub
+
+    Friend Shared Function GetGlobalSettings(ByVal siteFiles As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_GlobalSettings_V1()
+    End Function
+
+    Friend Shared Function GetSiteSettings(ByVal siteFiles As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).SiteSettings_V1()
+    End Function
+
+    Friend Shared Function GetCustomisedAward(ByVal siteFiles As Object, ByVal ownerForm As Object) As Object
+        Return DirectCast(siteFiles, clsSiteFiles).Site_CustomisedAward(DirectCast(ownerForm, Form))
+    End Function
 End Class
 End Namespace

@@ -91,7 +91,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
     End Function
 
     Function SalesProfitWord() As String
-        Return If(_comodFiles.SiteSettings.UseSales, _comodFiles.LanguageFile.General.Sales(0), _comodFiles.LanguageFile.General.Profit(0))
+        Return If(_comodFiles.SiteSettings.UseSales, CStr(StringTable.StringTable.GetMessageText(191182)), CStr(StringTable.StringTable.GetMessageText(581082)))
     End Function
 
     Function MakeHistoryTable() As DataTable
@@ -168,7 +168,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
             SQL += "[Month]"
         End If
 
-        Result = ClientDB.GetDataTable(SQL)
+        Result = modSportal.Get_SportalTable(SQL)
         _reportTable = Result
         Return _reportTable
 

@@ -37,7 +37,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
 
         ' Last year's rows are brought into this year's table, so both years' figures sit in one
         ' table for the grouping below.
-        SalesAndWagesQueryTable.Merge(SalesAndWagesQueryTable_LY, KeyColumns, KeyColumns)
+        CompilerShims.RosterHelpers.MergeTableData(SalesAndWagesQueryTable, SalesAndWagesQueryTable_LY, KeyColumns, KeyColumns)
 
         Dim view As DataView = SalesAndWagesQueryTable.DefaultView
         view.RowFilter = ""

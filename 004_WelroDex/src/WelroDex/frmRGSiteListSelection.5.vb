@@ -48,8 +48,8 @@ Partial Public Class frmRGSiteListSelection
                     Dim key As String = CompilerShims.RosterHelpers.PageIndexes.Keys(I)
 
                     Dim sitename As String = CompilerShims.RosterHelpers.PageIndexes(key).SiteName
-                    Dim PrimaryClient As String = CompilerShims.RosterHelpers.PageIndexes(key).PrimaryClient
-                    Dim sitecode As String = CompilerShims.RosterHelpers.PageIndexes(key).SiteCode
+                    Dim PrimaryClient As String = CompilerShims.RosterHelpers.PageIndexes(key).Region
+                    Dim sitecode As String = CompilerShims.RosterHelpers.PageIndexes(key).PayGroupBatch
                     Dim tdept As String = ""
 
                     'Add dept name (except for the default)

@@ -117,7 +117,7 @@ Partial Public Class frmRGSiteListSelection
                 Dim vMySiteTranDetail = GarviDex.Sites(vSitesCount).FullSiteName
 
                 ' Sites failing this check are left as they are, neither hidden nor shown.
-                If _comodFiles.Access.CurrentClientIsAcces() Or _comodFiles.Access.isAccesDentistStore(GarviDex.Sites(vSitesCount).SiteName) Then
+                If _comodFiles.Access.MainSiteIsAvailable() Or _comodFiles.Access.SiteIsAvailable(GarviDex.Sites(vSitesCount).SiteName) Then
 
                     If vCheckDate = 0 Then
                         ' Aligned periods show only sites without an override.
@@ -206,7 +206,7 @@ Partial Public Class frmRGSiteListSelection
     Private Sub RaiseGridSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
         ' Disabling the timer makes one batch of changes raise a single notification.
-        tmrSelectionChanged.Enabled = False
+        tmrSearch.Enabled = False
         ShowStats()
         RaiseEvent GridSelectionChanged(sender, Nothing)
 
@@ -227,7 +227,7 @@ Partial Public Class frmRGSiteListSelection
     End Sub
 
     Private Sub ToggleSitePanel(ByVal sender As Object, ByVal e As System.EventArgs)
-        SitesSplitContainer.Panel1Collapsed = Not chkAdvFilter.Checked
+        scSites.Panel1Collapsed = Not chkAdvFilter.Checked
     End Sub
 
     Public Sub ShowStats()

@@ -140,5 +140,36 @@ Partial Public Class frmRGSiteListSelection
     Friend Shared Function GetListItemAt(ByVal items As Object, ByVal index As Integer) As Object
         Return DirectCast(items, ListView.ListViewItemCollection)(index)
     End Function
+
+    ' The column names are the words themselves; no translation table is held here.
+    Friend Shared Function DoTranslation(ByVal text As Object) As String
+        Return CStr(text)
+    End Function
+
+    ' Loads the sites this window can report on (the window's site files and the page indexes).
+    Friend Shared Sub ApplyFormStyle(ByVal target As Object)
+        CompilerShims.RosterHelpers.RefreshSiteAccess(DirectCast(target, Form))
+    End Sub
+
+    ' The filter timer: stopped while a filter runs and started again at its end.
+    Friend Shared Function GetSelectedSiteData(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).GetFilterTimer()
+    End Function
+
+    Friend Shared Function IsNotEqualConditional(ByVal first As Object, ByVal second As Object, ByVal TextCompare As Boolean) As Boolean
+        Return Microsoft.VisualBasic.CompilerServices.Operators.CompareString(CStr(first), CStr(second), TextCompare) <> 0
+    End Function
+
+    Friend Shared Sub SetGridCellByName(ByVal grid As Object, ByVal row As Integer, ByVal columnName As Object, ByVal value As Object)
+        DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase)(row, CStr(columnName)) = value
+    End Sub
+
+    Friend Shared Function InvokeFormMethod(ByVal target As Object) As Object
+        Return DirectCast(target, frmRGSiteListSelection).LoadTimer
+    End Function
+
+    Friend Sub SetFilterTimer(ByVal value As Timer)
+        tmrFilter = value
+    End Sub
 End Class
 End Namespace

@@ -34,7 +34,7 @@ Partial Public Class frmRGStaffList
         End If
 
       Case 2
-        If chkDob(False) Then
+        If DobGroupCheck(False) Then
           ' Equal dates pass; only a start after the end fails, as in the two ranges below.
           vHasRequiredInformation = (DateTime.Compare(dtpdobstart.Value, dtpDobEnd.Value) <= 0)
           If (Not vHasRequiredInformation) Then
@@ -42,14 +42,14 @@ Partial Public Class frmRGStaffList
             vHasRequiredInformation = False
           End If
         End If
-        If chkStartDate(False) Then
+        If _chkStartdate(False) Then
           vHasRequiredInformation = (DateTime.Compare(dtpStartDateStart.Value, dtpstartdateend.Value) <= 0)
           If (Not vHasRequiredInformation) Then
             vList.Add(CStr(GetLocalizedText(585604)))
             vHasRequiredInformation = False
           End If
         End If
-        If chkTermDate(False) Then
+        If _chktermdate(False) Then
           vHasRequiredInformation = (DateTime.Compare(dtptermdatestart.Value, dtpTermDateEnd.Value) <= 0)
           If (Not vHasRequiredInformation) Then
             vList.Add(CStr(GetLocalizedText(585742)))

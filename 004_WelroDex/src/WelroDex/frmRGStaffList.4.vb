@@ -148,7 +148,7 @@ Partial Public Class frmRGStaffList
 
             Nr("PWDOnly") = If(StaffItem.ClockWithPassword, "Y", "N")
 
-            If ReportType = eReportType.Standard AndAlso _comodFiles.GarviDex.Custom.ShowContractedHours Then
+            If ReportType = eReportType.StaffList AndAlso _comodFiles.GarviDex.Custom.ShowContractedHours Then
                 Nr(StringTable.StringTable.GetMessageText(586202)) = StaffItem.ContractHrs.Value
             End If
 

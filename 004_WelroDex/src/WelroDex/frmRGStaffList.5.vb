@@ -112,7 +112,7 @@ Partial Public Class frmRGStaffList
 
             ' Contracted hours appear only for financial history reports, and only when that
             ' setting is on.
-            If ReportType = eReportType.FinancialHistory Then
+            If ReportType = eReportType.StaffList Then
                 If _comodFiles.GarviDex.Custom.ShowContractedHours Then
                     .Columns.Add(GetLocalizedText(586202))
                 End If

@@ -30,7 +30,7 @@ Partial Public Class frmRGStaffList
         Dim d As DateTime
 
         ' The table must exist before AddRow fills it.
-        BuildStaffTable()
+        MakeDataTable()
         ShowTotalsAtTop = True
         userName = Cloud.Session.modSession.Username
 
@@ -102,7 +102,7 @@ Partial Public Class frmRGStaffList
                         End If
 
                         ' DOB is handled here
-                        If chkDob(False) AndAlso mstaffitm.DOB.Set Then
+                        If DobGroupCheck(False) AndAlso mstaffitm.DOB.Set Then
                             qualified = (qualified And mstaffitm.DOB.Set) AndAlso DateTime.Compare(mstaffitm.DOB.Value, dtpDobStart.Value.Date) >= 0
                             qualified = (qualified And mstaffitm.DOB.Set) AndAlso DateTime.Compare(mstaffitm.DOB.Value, dtpDobEnd.Value.Date) <= 0
                         End If

@@ -24,10 +24,10 @@ Partial Public Class frmRGStaffList
         ' every other report type.
         If ReportType = eReportType.Qualifications Then
             lblQualExp.Visible = True
-            chkQualExpDate.Visible = True
+            _chkQualExpDate.Visible = True
         Else
             lblQualExp.Visible = False
-            chkQualExpDate.Visible = False
+            _chkQualExpDate.Visible = False
         End If
 
         ' The first column is the top grouping level, and each of its groups starts on a new page.
@@ -169,9 +169,9 @@ Partial Public Class frmRGStaffList
     ''' also unticked, so a hidden tick cannot still apply.
     ''' </summary>
     Private Sub UpdateCheckStates(ByVal sender As Object, ByVal e As System.EventArgs)
-        chkTermDate.Enabled = chkShowTerminated.Checked
-        If chkTermDate.Enabled = False Then
-            chkTermDate(False) = False
+        _chktermdate.Enabled = chkShowTerminated.Checked
+        If _chktermdate.Enabled = False Then
+            _chktermdate(False) = False
         End If
     End Sub
 
@@ -185,7 +185,7 @@ Partial Public Class frmRGStaffList
 
             ' When filtering by expiry date, rows are not merged and the title carries the start
             ' and end of the range.
-            If chkQualExpDate(False) Then
+            If _chkQualExpDate(False) Then
                 ReportGrid.AllowMerging = AllowMergingEnum.None
                 ReportTitle = BaseReportName & StringResources2.StringTable.GetMessageText(586786) & dtExpStart.Value.ToString(StringResources2.StringTable.GetMessageText(67538)) & StringResources2.StringTable.GetMessageText(63582) & dtExpEnd.Value.ToString(StringResources2.StringTable.GetMessageText(67538))
             Else
@@ -224,7 +224,7 @@ Partial Public Class frmRGStaffList
                         End If
 
                         Dim userData As Object = .Rows(r).UserData
-                        Dim sizes As System.Drawing.Size = _reportUtils.MeasureTextSize(ReportGrid, CStr(userData))
+                        Dim sizes As System.Drawing.Size = _reportUtils.Textwidth(ReportGrid, CStr(userData))
 
                         levelWidths(level) = Math.Max(CSng(sizes.Width), levelWidths(level))
                         mWidth = Math.Max(levelWidths(level), mWidth)

@@ -109,5 +109,23 @@ Partial Public Class frmRGStaffList
     Friend Shared Function AdjustForDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
         Return Global.WelroDex.clsFormWrappers.frmRGClockOnDepartmentandRoleMobileOnly.AdjustForDummySites(siteFiles, value)
     End Function
+
+    Friend Shared Function CAN_USER(ByVal target As Object, ByVal permission As enumUserPerm) As Boolean
+        Return DirectCast(target, clAccess).Allowed(permission)
+    End Function
+
+    Friend Shared Function FetchPayLevel(ByVal payLevelName As Object, ByVal atDate As Object, ByVal qualifications As Object, ByVal siteId As Object) As Object
+        Return _comodMain.GetPayLevel(DirectCast(payLevelName, String), DirectCast(atDate, ObsaTo.Core.OptionalDate), DirectCast(qualifications, clQualifications), DirectCast(siteId, String))
+    End Function
+
+    Friend Shared Function IsStringValid(ByVal siteCode As Object) As Boolean
+        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+    End Function
+
+    ' With "restrict to main site" ticked, a staff member is listed only at their main site.
+    Friend Shared Function IsStaffEligible(ByVal settings As Object, ByVal staff As Object, ByVal siteCode As Object, ByVal RestrictToMainSite As Boolean, ByVal IncludeSubSites As Boolean) As Boolean
+        If Not RestrictToMainSite Then Return True
+        Return StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.ThisIsMainSiteForStaffMember(DirectCast(staff, ObsaTo.Core.StaffListItem), CStr(siteCode), DirectCast(settings, clGarviDexSettings))
+    End Function
 End Class
 End Namespace

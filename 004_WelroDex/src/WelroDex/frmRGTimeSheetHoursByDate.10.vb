@@ -20,7 +20,7 @@ Partial Public Class frmRGTimeSheetHoursByDate
     Private Sub ResetReportLayout(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdSpreadsheet.CheckedChanged
         IsCustom = False
         GridActions.ResetCols()
-        Me.FlexGroupControl.Groups = ""
+        Me.ReportGroup.Groups = ""
     End Sub
 
     Private Sub CopyAnnualLeaveCodesToText()

@@ -28,7 +28,7 @@ Namespace WelroDex
             AddHandler SrDepts.GridSelectionChanged, AddressOf LoadStaffSelByDepts
             AddHandler ReportReady, AddressOf FixHeadings
             AddHandler rdRoster.CheckedChanged, AddressOf LoadPeriodsWhenReady
-            AddHandler rdClockedHours.CheckedChanged, AddressOf LoadPeriodsWhenReady
+            AddHandler rdTimeSheet.CheckedChanged, AddressOf LoadPeriodsWhenReady
 
             AddLBHandlers()
             LoadLastRunSettingsForUser()
@@ -44,10 +44,10 @@ Namespace WelroDex
         End Sub
 
         Public Sub AddLBHandlers()
-            Dim ALChanged As ItemView = AddressOf CopyAnnualLeaveCodesToText
-            Dim SLChanged As ItemView = AddressOf CopySickLeaveCodesToText
-            Dim ToilBankedChanged As ItemView = AddressOf CopyToilBankedToText
-            Dim ToilPaidChanged As ItemView = AddressOf CopyToilPaidRolesToText
+            Dim ALChanged As ItemCheckedEventHandler = AddressOf CopyAnnualLeaveCodesToText
+            Dim SLChanged As ItemCheckedEventHandler = AddressOf CopySickLeaveCodesToText
+            Dim ToilBankedChanged As ItemCheckedEventHandler = AddressOf CopyToilBankedToText
+            Dim ToilPaidChanged As ItemCheckedEventHandler = AddressOf CopyToilPaidRolesToText
 
             ' Removing before adding keeps one handler per list box if this runs more than once.
             ' Delegates from the same method and instance compare equal, so the new delegate still
@@ -104,7 +104,7 @@ Namespace WelroDex
         End Sub
 
         Public Sub C1ReportGridLoaded(ByVal sender As Object, ByVal e As EventArgs)
-            Dim GroupCount As Integer = FlexGroupControl1.Groups.Split(","c).ToList.Count
+            Dim GroupCount As Integer = ReportGroup.Groups.Split(","c).ToList.Count
             For i As Integer = 0 To ReportGrid.Cols.Count - 1
             Next
         End Sub

@@ -27,7 +27,7 @@ Partial Public Class frmRGTimeSheetHoursByDate
 
         ' The layout comes from the radio button rather than from DepartmentsBeingUsed, so styles
         ' always match the chosen layout.
-        If rbSpreadsheet.Checked Then
+        If rdSpreadsheet.Checked Then
             UseGrid.VisualStyle = VisualStyle.Custom
 
             TheStyle = AddStyle(UseGrid, clReportGridActions.HeaderStyle, clGridComponents.NormalStyleName)
@@ -260,7 +260,7 @@ NextColNo:
     Public Sub SetReportGroupActions(ByVal DepartmentsBeingUsed As Boolean)
         Dim TheFlexGrid As C1FlexGrid
 
-        If rbSpreadsheet.Checked Then
+        If rdSpreadsheet.Checked Then
             TheFlexGrid = ReportGrid
             SRGSpreadSheet(TheFlexGrid, DepartmentsBeingUsed)
             ReportGrid = TheFlexGrid

@@ -78,5 +78,19 @@ Partial Public Class frmRGTimeSheetHoursByDate
     Friend Shared Function LookupValue(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
+
+    Friend Shared Function GetPayLevelAdjust(ByVal payLevelName As Object, ByVal atDate As Object, ByVal qualifications As Object, ByVal siteId As Object) As Object
+        Return _comodMain.GetPayLevel(DirectCast(payLevelName, String), DirectCast(atDate, ObsaTo.Core.OptionalDate), DirectCast(qualifications, clQualifications), DirectCast(siteId, String))
+    End Function
+
+    Friend Shared Sub RemoveFlexFilterRow(ByVal target As Object)
+        DirectCast(target, FlexGroupControl).RemoveFilterRow()
+    End Sub
+
+    ' The site's timesheet for the period, as the roster's sheet is built on (an empty one when
+    ' the site has none).
+    Friend Function BuildSiteReport(ByVal siteFiles As Object, ByVal StartDate As Date, ByVal EndDate As Date) As Object
+        Return CompilerShims.RosterHelpers.FindTimesheetForPeriod(Me, DirectCast(siteFiles, clsSiteFiles), StartDate, EndDate)
+    End Function
 End Class
 End Namespace

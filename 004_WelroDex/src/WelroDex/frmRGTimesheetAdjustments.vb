@@ -475,6 +475,72 @@ RestoreSettings:
 
             End Function
 
+
+            Friend Shared Function IsValidKey(ByVal siteCode As Object) As Boolean
+                Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
+            End Function
+
+            Friend Shared Function LookupByIndex(ByVal id As Integer) As Object
+                Return StringTable.StringTable.GetMessageText(id)
+            End Function
+
+            Friend Shared Function IsCheckBoxChecked10(ByVal checkBox As Object) As Boolean
+                Return DirectCast(checkBox, CheckBox).Checked
+            End Function
+
+            Friend Shared Function GetMostRecentOnlyCheckBox(ByVal target As Object) As Object
+                Return DirectCast(target, frmRGMultiSiteTimeSheet).chkMostRecentOnly
+            End Function
+
+            Friend Shared Function AdjustDummySites(ByVal siteFiles As Object, ByVal value As Object) As Object
+                Return DirectCast(siteFiles, clsSiteFiles).AdjustForDummysites_FromCentralised(value)
+            End Function
+
+            Friend Shared Function GetSitePayGroups2(ByVal siteFiles As Object, ByVal ownerForm As Object) As Object
+                Return DirectCast(siteFiles, clsSiteFiles).Site_PayGroups(DirectCast(ownerForm, Form))
+            End Function
+
+            Friend Shared Function GetColumnDisplayName(ByVal column As Object) As Object
+                Dim col As ObsaTo.Core.PayGroup.Column = DirectCast(column, ObsaTo.Core.PayGroup.Column)
+                Return If(col.Alias <> "", col.Alias, col.Name)
+            End Function
+
+            Friend Shared Function GetTimesheetStartDate3(ByVal timesheet As Object) As Date
+                Return DirectCast(timesheet, Timesheet).StartDate
+            End Function
+
+            Friend Shared Function GetTimesheetEndDate3(ByVal timesheet As Object) As Date
+                Return DirectCast(timesheet, Timesheet).EndDate
+            End Function
+
+            Friend Shared Function IsEmployeeInAllowedDepts2(ByVal siteFiles As Object, ByVal staff As Object) As Boolean
+                Return DirectCast(siteFiles, clsSiteFiles).EmployeeInAllowedDepts(DirectCast(staff, StaffListItem))
+            End Function
+
+            Friend Shared Function CheckDepartmentsRestricted(ByVal siteFiles As Object) As Boolean
+                Return DirectCast(siteFiles, clsSiteFiles).RestrictDepartments()
+            End Function
+
+            Friend Shared Function AreAllDepartmentsAccessible3(ByVal siteFiles As Object) As Boolean
+                Return DirectCast(siteFiles, clsSiteFiles).AllDepartmentsAccessible()
+            End Function
+
+            Friend Shared Function IsRadioButtonChecked(ByVal radio As Object) As Boolean
+                Return DirectCast(radio, RadioButton).Checked
+            End Function
+
+            Friend Shared Function GetSurnameFirstNameRadio3(ByVal target As Object) As Object
+                Return DirectCast(target, frmRGMultiSiteTimeSheet).rdSurnameFirstName
+            End Function
+
+            Friend Shared Function GetDefaultDepartmentForStaff(ByVal staff As Object, ByVal siteCode As Object, ByVal settings As Object) As Object
+                Return StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(DirectCast(staff, StaffListItem), CStr(siteCode), DirectCast(settings, clGarviDexSettings))
+            End Function
+
+            Friend Shared Sub RemoveGridColumn2(ByVal gridActions As Object, ByVal columnName As Object)
+                DirectCast(gridActions, clGRidActions).RemoveColumn(CStr(columnName))
+            End Sub
+
         End Class
 
     End Class

@@ -4,6 +4,13 @@ Imports ObsaTo.Core
 Namespace WelroDex
 Public Class frmRGTimesheetNotes
 
+    ' The report's identity, its ID and its name.
+    Private NotInheritable Class Define
+        Friend NotInheritable Class ReportName
+            Friend Const TimesheetNotesList As String = "Timesheet Notes"
+        End Class
+    End Class
+
     Private ThisReportID As String = Define.ReportName.TimesheetNotesList
     Private ReportName As String = Define.ReportName.TimesheetNotesList
     Private Util As New Utils

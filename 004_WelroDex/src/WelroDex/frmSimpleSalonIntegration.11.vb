@@ -4,7 +4,7 @@ Namespace WelroDex
 
         Public Sub ShowSSRosterForDate()
             Dim SiteList As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = BridaToSync.RosterSync2.LoadSiteInfos(AccessibleSites, False, False)
-            Dim SDate As Date = dpRosterStartDate.Value
+            Dim SDate As Date = dtRosterstartDate.Value
             Dim EDate As Date = SDate.AddDays(6)
 
             Dim MasterSI As SimpleSalonAPI.SimpleSalonSiteInfo = BridaToSync.RosterSync2.FindMasterSite(SiteList)

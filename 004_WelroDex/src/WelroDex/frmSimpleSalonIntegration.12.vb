@@ -35,7 +35,7 @@ Partial Public Class frmSimpleSalonIntegration
         userName = txtDomeUserName.Text
         password = txtDomePassword.Text ' password can be nothing
         siteCode = CStr(cboSiteMappingsiteList.SelectedValue)
-        companyId = txtCompanyId.Text
+        companyId = txtDomeId.Text
 
         siteInfo = New SimpleSalonSiteInfo(siteCode)
         siteInfo.UserName = userName
@@ -70,10 +70,10 @@ Partial Public Class frmSimpleSalonIntegration
 
     Private Sub GenerateRoster(sender As System.Object, e As System.EventArgs)
 
-        Dim userId As String = CStr(cboSiteMappingCredentialsUserList.SelectedValue)
+        Dim userId As String = CStr(cboSiteMappingsiteList.SelectedValue)
         Dim thisCredential As clGarviDexSettings = CType(ReadGarvidexData(userId), clGarviDexSettings)
 
-        Dim newStartDate As Date = dte_SiteMappingStartDate.Value
+        Dim newStartDate As Date = dtRosterstartDate.Value
         ' The range is inclusive, so 13 days gives a fortnight and 6 a week: a start on day 1 ends
         ' on day 14 or day 7.
         Dim newEndDate As Date = newStartDate.AddDays(If(thisCredential.FortnightlyRoster, 13, 6))
@@ -87,7 +87,7 @@ Partial Public Class frmSimpleSalonIntegration
 #Region "Load Site Info"
 
     Public Sub LoadSiteInfo()
-        _siteMapping.LoadInfo(modSession.Username, VFDDataGrid, AccessibleSites, _siteNames)
+        _siteMapping.LoadInfo(modSession.Username, grdExtIntSiteMappings, AccessibleSites, _siteNames)
 
         If chkUseDomeCred.Checked Then
 
@@ -97,21 +97,21 @@ Partial Public Class frmSimpleSalonIntegration
 
                 Dim thisSite As String = CStr(cboSiteMappingsiteList.SelectedValue)
                 Dim firstRow As Integer = -1
-                Dim searchRow As Integer = VFDDataGrid.Cols.IndexOf(_siteMapping.col_Name_SITECODE)
+                Dim searchRow As Integer = grdExtIntSiteMappings.Cols.IndexOf(_siteMapping.col_Name_SITECODE)
                 ' searchRow holds a column index. When no row matches, firstRow stays -1 and the
                 ' loop below starts at row 0.
-                firstRow = VFDDataGrid.FindRow(thisSite, 1, searchRow, False, True, True)
+                firstRow = grdExtIntSiteMappings.FindRow(thisSite, 1, searchRow, False, True, True)
 
                 ' Only the matched row takes the typed company ID. Later rows get their companies
                 ' from the lookup for their own site code.
                 If firstRow > 0 Then
-                    VFDDataGrid.Item(firstRow, _siteMapping.col_Name_SSCOMPANY) = txtCompanyId.Text
+                    grdExtIntSiteMappings.Item(firstRow, _siteMapping.col_Name_SSCOMPANY) = txtDomeId.Text
                 End If
 
-                For otherRow As Integer = firstRow + 1 To VFDDataGrid.Rows.Count - 1
+                For otherRow As Integer = firstRow + 1 To grdExtIntSiteMappings.Rows.Count - 1
                     ' copy matching
-                    If VFDDataGrid.Item(otherRow, _siteMapping.col_Name_SSCOMPANY) = "" Then
-                        VFDDataGrid.Item(otherRow, _siteMapping.col_Name_SSCOMPANY) = BridaToSync.RosterSync2.JoinWithSeparator(BridaToSync.RosterSync2.GetLookupValues(CStr(VFDDataGrid.Item(otherRow, _siteMapping.col_Name_SITECODE))))
+                    If grdExtIntSiteMappings.Item(otherRow, _siteMapping.col_Name_SSCOMPANY) = "" Then
+                        grdExtIntSiteMappings.Item(otherRow, _siteMapping.col_Name_SSCOMPANY) = BridaToSync.RosterSync2.JoinWithSeparator(BridaToSync.RosterSync2.GetLookupValues(CStr(grdExtIntSiteMappings.Item(otherRow, _siteMapping.col_Name_SITECODE))))
                     End If
                 Next
             End If

@@ -49,7 +49,7 @@ Partial Public Class frmSimpleSalonIntegration
             tcSSConfig.TabPages.Remove(tpSiteMapping)
             tcSSConfig.TabPages.Remove(tpRosterTypeToRole)
         End If
-        tcSSConfig.TabPages.Remove(tpLists)
+        tcSSConfig.TabPages.Remove(tpLiists)
         tcSSConfig.TabPages.Remove(tpRosterPreview)
     End Sub
 

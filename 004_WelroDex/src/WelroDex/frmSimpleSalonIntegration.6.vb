@@ -178,7 +178,7 @@ Partial Public Class frmSimpleSalonIntegration
                 ' The same three roster options from the check boxes are written to every site.
                 x.RosterOptions.KeepExistingShiftsforNonSimpleSalonOperators = chkKeepExistingShiftsforNonSimpleSalonOperators.Checked
                 x.RosterOptions.CreateShiftForUnknownStaffasUnassignedShift = chkCreateShiftForUnknownStaffasUnassignedShift.Checked
-                x.RosterOptions.DoNotImportShiftForOperatorsWithBlankNames = chkDoNotImportShiftForOperatorsWithBlankNames.Checked
+                x.RosterOptions.DoNotImportShiftForOperatorsWithBlankNames = chkIgnoreopsWithBlankNames.Checked
                 ' Under master authentication, non-master sites drop their own token. Every site
                 ' records the selected master site code.
                 If useMaster Then

@@ -161,7 +161,7 @@ Partial Public Class frmSimpleSalonIntegration
         ' Unticking chkEnabled disables every site. Ticking it enables only sites with a company.
         For i = 1 To grdExtIntSiteMappings.Rows.Count - 1
             'a site is enabled only when it has a salon company
-            grdExtIntSiteMappings.Rows.Item(i)(colEnabled) = chkEnabled.Checked AndAlso grdExtIntSiteMappings.Rows.Item(i)(colCompany) IsNot Nothing AndAlso Not String.IsNullOrEmpty(CStr(grdExtIntSiteMappings.Rows.Item(i)(colCompany)))
+            grdExtIntSiteMappings.Rows.Item(i)(colEnabled) = chkEnable.Checked AndAlso grdExtIntSiteMappings.Rows.Item(i)(colCompany) IsNot Nothing AndAlso Not String.IsNullOrEmpty(CStr(grdExtIntSiteMappings.Rows.Item(i)(colCompany)))
         Next
     End Sub
 

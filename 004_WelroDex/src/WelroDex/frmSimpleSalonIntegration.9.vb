@@ -12,7 +12,7 @@ Partial Public Class frmSimpleSalonIntegration
         Dim wlDateFrom As Date = dtRosterstartDate.Value
         wlDateFrom.AddDays(6)
 
-        Dim siteCode As String = CType(cbxSite.SelectedItem, String)
+        Dim siteCode As String = CType(cboRosterSiteList.SelectedItem, String)
 
         Dim ut As New Utils
         Dim rosterData As New DataTable
@@ -128,7 +128,7 @@ Partial Public Class frmSimpleSalonIntegration
         Next
 
         ' With no fixed columns, column 0 is a data column and can carry the tree.
-        c1SimpleSalon.Cols.Fixed = 0
+        grdExternalRoster.Cols.Fixed = 0
 
         If rosterData.Rows.Count > 0 Then
 
@@ -138,7 +138,7 @@ Partial Public Class frmSimpleSalonIntegration
 
         End If
 
-        With c1SimpleSalon
+        With grdExternalRoster
 
             .DataSource = rosterData
 
@@ -179,7 +179,7 @@ Partial Public Class frmSimpleSalonIntegration
     Public Sub LoadLists()
 
         ' Only these two list types are handled; any other text loads nothing.
-        Select Case CType(cbxResourceType.Text, String)
+        Select Case CType(cboSSListTypes.Text, String)
 
             Case "Resources"
                 ShowSSResourcesList()
@@ -197,7 +197,7 @@ Partial Public Class frmSimpleSalonIntegration
 
         Dim masterSite = BridaToSync.RosterSync2.FindMasterSite(siteList)
 
-        Dim currented_site As String = CType(Me.cbxSite.SelectedItem, String)
+        Dim currented_site As String = CType(Me.cboListsSiteList.SelectedItem, String)
         Dim siteID = currented_site
         Dim ut As New Utils
 
@@ -222,8 +222,8 @@ Partial Public Class frmSimpleSalonIntegration
 
         For row_idx As Integer = 0 To se.Count - 1
 
-            pbProgress.Maximum = se.Count
-            pbProgress.Value = row_idx + 1
+            pbload.Maximum = se.Count
+            pbload.Value = row_idx + 1
             ' Let the progress bar repaint during the loop of remote calls.
             Application.DoEvents()
 

@@ -77,7 +77,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         ' The approval actions tab is only kept when the site uses the combined leave form.
         If _comodFiles.SiteSettings.UseCombinedLeaveForm Then
         Else
-            tcLeaveRestrictions.TabPages.Remove(tpLeaveApprovalActions)
+            tcRestrict.TabPages.Remove(tpLeaveApprovalActions)
         End If
         ckHideUnhideNtBookable.Checked = True
 
@@ -103,7 +103,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
             .Cols.Frozen = 1
         End With
 
-        With grdLeaveRoles
+        With grdEmailNotifications
             .Rows.Count = 1
             .Cols.Count = 1
             .Rows.Fixed = 1
@@ -185,7 +185,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         Dim Leave_UnitTypeStr As String
         Dim dset As DataTable
 
-        dset = _odbc.GetDataTable("SELECT * FROM SiteLeaveInfo " & "WHERE SiteCode = " & DataUtils.SQuote(GetSiteCodeForSportal()))
+        dset = modSportal.Get_SportalTable("SELECT * FROM SiteLeaveInfo " & "WHERE SiteCode = " & DataUtils.SQuote(GetSiteCodeForSportal()))
         ' With no SiteLeaveInfo row for this site, the form closes and no settings are loaded.
         If dset.Rows.Count = 0 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Invalid access level. Cannot Save.", MsgBoxStyle.OkOnly, Nothing)

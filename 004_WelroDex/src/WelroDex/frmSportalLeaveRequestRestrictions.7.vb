@@ -150,5 +150,12 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         Return If(value, "").Replace("'", "''")
     End Function
 
+    ''' <summary>
+    ''' The same, through the caller's SQL helper.
+    ''' </summary>
+    Private Shared Function EscapeSqlText(sqlUtils As Utils, value As String) As String
+        Return sqlUtils.EscapeSql(If(value, ""))
+    End Function
+
 End Class
 End Namespace

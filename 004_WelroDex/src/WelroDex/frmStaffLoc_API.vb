@@ -19,7 +19,7 @@ Public Class frmStaffLoc_API
         Dim i As Integer
         If WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.List(Me, Cloud.Session.modSession.Username, New List(Of String), LocationOptions, False, False) Then
             For i = 0 To LocationOptions.Count - 1
-                If LocationOptions(i).Time.ClockMethod = ObsaTo.eClockMethod.None Then Continue For
+                If LocationOptions(i).Time.ClockMethod = ObsaTo.Core.ClockMethod.NO_CLOCKING Then Continue For
                 If LocationOptions(i).Superseded Then Continue For
                 If LocationOptions(i).LocationName.Trim = "" Then Continue For
                 grdLocations.usrColumns.Add(80, LocationOptions(i).LocationName, uctGrid.enumType.CHECKBOX, False, LocationOptions(i).LocationName, Nothing)

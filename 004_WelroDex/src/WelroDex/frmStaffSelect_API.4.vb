@@ -107,7 +107,7 @@ Partial Public Class frmStaffSelect_API
         lvwItem.SubItems.Add("")
 
         'Look for this staff member at each linked site
-        For siteIndex As Int32 = 0 To App.RosterHelpers.Sites.Count - 1
+        For siteIndex As Int32 = 0 To App.RosterHelpers.RosterEntries.Count - 1
             Dim siteStaffCode As String = ""
 
             ' With a centralised payroll bureau, the same staff code is used at every site.
@@ -116,9 +116,9 @@ Partial Public Class frmStaffSelect_API
             If _comodFiles.GarviDex.CentralisedPayrollBureau Then
                 siteStaffCode = staffMember.Code
             ElseIf staffMember.ExternalPayrollCode <> "" Then
-                Dim siteStaffIndex As Int32 = App.RosterHelpers.Sites(siteIndex).Staff.IndexOfExternalPayrollCode("", staffMember.ExternalPayrollCode, False)
+                Dim siteStaffIndex As Int32 = App.RosterHelpers.RosterEntries(siteIndex).Staff.IndexOfExternalPayrollCode("", staffMember.ExternalPayrollCode, False)
                 If siteStaffIndex <> -1 Then
-                    siteStaffCode = App.RosterHelpers.Sites(siteIndex).Staff(siteStaffIndex).Code
+                    siteStaffCode = App.RosterHelpers.RosterEntries(siteIndex).Staff(siteStaffIndex).Code
                 End If
             End If
 
@@ -128,7 +128,7 @@ Partial Public Class frmStaffSelect_API
             ' This block has no Case Else, so an unmatched type leaves the row unchanged. When
             ' several sites match, the later site's name overwrites column 5.
             If _comodFiles.Access.IncludeAvailability AndAlso Not availFound Then
-                For Each siteAvail As clAvailability.Entry In App.RosterHelpers.Sites(siteIndex).Avail
+                For Each siteAvail As clAvailability.Entry In App.RosterHelpers.RosterEntries(siteIndex).Availability
                     Dim siteAvailStart As Date = CDate(siteAvail.StartDate.ToShortDateString())
                     Dim siteAvailEnd As Date = CDate(siteAvail.EndDate.ToShortDateString())
 
@@ -144,27 +144,27 @@ Partial Public Class frmStaffSelect_API
                                 lvwItem.BackColor = Color.Red
                                 lvwItem.ForeColor = Color.White
                                 lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(4).Text = StringTable.StringTable.GetMessageText(677082)
-                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.Sites(siteIndex).SiteName
+                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.RosterEntries(siteIndex).Label
                             Case enmAvailTypes.BEFORE
                                 lvwItem.BackColor = Color.Yellow
                                 lvwItem.ForeColor = Color.Black
                                 lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(4).Text = StringTable.StringTable.GetMessageText(806604) & siteAvailDay.Span.StartTime.ToString()
-                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.Sites(siteIndex).SiteName
+                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.RosterEntries(siteIndex).Label
                             Case enmAvailTypes.AFTER
                                 lvwItem.BackColor = Color.Yellow
                                 lvwItem.ForeColor = Color.Black
                                 lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(4).Text = StringTable.StringTable.GetMessageText(806584) & siteAvailDay.Span.StartTime.ToString()
-                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.Sites(siteIndex).SiteName
+                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.RosterEntries(siteIndex).Label
                             Case enmAvailTypes.BETWEEN
                                 lvwItem.BackColor = Color.Orange
                                 lvwItem.ForeColor = Color.Black
                                 lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(4).Text = StringTable.StringTable.GetMessageText(806626) & siteAvailDay.Span.StartTime.ToString() & StringTable.StringTable.GetMessageText(25248) & siteAvailDay.Span.EndTime.ToString()
-                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.Sites(siteIndex).SiteName
+                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.RosterEntries(siteIndex).Label
                             Case enmAvailTypes.OUTSIDE
                                 lvwItem.BackColor = Color.Yellow
                                 lvwItem.ForeColor = Color.Black
                                 lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(4).Text = StringTable.StringTable.GetMessageText(806650) & siteAvailDay.Span.StartTime.ToString() & StringTable.StringTable.GetMessageText(25248) & siteAvailDay.Span.EndTime.ToString()
-                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.Sites(siteIndex).SiteName
+                                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = App.RosterHelpers.RosterEntries(siteIndex).Label
                         End Select
 
                         siteAvailDay = Nothing
@@ -173,20 +173,20 @@ Partial Public Class frmStaffSelect_API
             End If
 
             'Find the staff member's row in the site's roster for the current day
-            Dim rowIndex As Int32 = App.RosterHelpers.Sites(siteIndex).Roster.rawDays(DayIndex).Rows.IndexOf(siteStaffCode)
+            Dim rowIndex As Int32 = App.RosterHelpers.RosterEntries(siteIndex).Roster.rawDays(DayIndex).Rows.IndexOf(siteStaffCode)
 
             ' Only the first linked site where the member has a shift that day is shown, because
             ' of the Exit For. The shift text replaces any site availability note in column 5, and
             ' the row turns yellow.
-            If rowIndex <> -1 AndAlso App.RosterHelpers.Sites(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits.Count > 0 Then
+            If rowIndex <> -1 AndAlso App.RosterHelpers.RosterEntries(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits.Count > 0 Then
                 ' The shift runs from the first split's start to the last split's end, so gaps
                 ' between splits are not shown. Times are anchored to RosterStartDate plus
                 ' DayIndex, so DayIndex must count days from that site roster's start.
-                Dim shiftStart As Date = App.RosterHelpers.Sites(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits(0).Span.StartTime.ToDate(App.RosterHelpers.Sites(siteIndex).Roster.RosterStartDate.AddDays(DayIndex), False)
-                Dim shiftEnd As Date = App.RosterHelpers.Sites(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits(App.RosterHelpers.Sites(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits.Count - 1).Span.EndTime.ToDate(App.RosterHelpers.Sites(siteIndex).Roster.RosterStartDate.AddDays(DayIndex), False)
+                Dim shiftStart As Date = App.RosterHelpers.RosterEntries(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits(0).Span.StartTime.ToDate(App.RosterHelpers.RosterEntries(siteIndex).Roster.RosterStartDate.AddDays(DayIndex), False)
+                Dim shiftEnd As Date = App.RosterHelpers.RosterEntries(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits(App.RosterHelpers.RosterEntries(siteIndex).Roster.rawDays(DayIndex).Rows(rowIndex).Splits.Count - 1).Span.EndTime.ToDate(App.RosterHelpers.RosterEntries(siteIndex).Roster.RosterStartDate.AddDays(DayIndex), False)
                 Dim shiftText As String = Format(shiftStart, StringTable.StringTable.GetMessageText(255326)) & StringTable.StringTable.GetMessageText(25248) & Format(shiftEnd, StringTable.StringTable.GetMessageText(255326))
 
-                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = shiftText & StringTable.StringTable.GetMessageText(189260) & App.RosterHelpers.Sites(siteIndex).SiteName
+                lvwStaff.Items(lvwStaff.Items.Count - 1).SubItems(5).Text = shiftText & StringTable.StringTable.GetMessageText(189260) & App.RosterHelpers.RosterEntries(siteIndex).Label
                 lvwItem.BackColor = Color.Yellow
                 lvwItem.ForeColor = Color.Black
                 Exit For

@@ -173,7 +173,7 @@ Namespace WelroDex
 
       If StaffTimesheet Is Nothing Then Exit Sub
 
-      If Not Access.HasPermission(enumUserPerm.SEE_FINANCIALS) Then Exit Sub
+      If Not Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then Exit Sub
 
       ' DayIndex is turned into an offset from RosterDate that depends on the site's starting
       ' weekday.
@@ -220,7 +220,7 @@ Namespace WelroDex
 
         If RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(intIndex), False, False) Then GoTo NextStaff
 
-        If Not Access.HasPermission(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+        If Not Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
           If StaffShowWages(App.RosterHelpers.CurrentStaff(intIndex)) Then GoTo NextStaff
         End If
 

@@ -10,6 +10,11 @@ Partial Public Class frmStaffSelect_API
 
         ' Specifies the value that keeps a row at the top of the list
 
+        Public Sub New(ByVal ColumnIndex As Integer, ByVal MatchText As String)
+            _columnIndex = ColumnIndex
+            _matchText = MatchText
+        End Sub
+
         ' This compares two listview items (may be either regular rows or the title (Create) row)
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
 

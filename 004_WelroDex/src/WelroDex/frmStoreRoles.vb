@@ -68,7 +68,7 @@ Public Class frmStoreRoles
             Exit Sub
         End If
 
-        chkControl.Value = _comodFiles.SiteSettings.CentralRoleControl
+        chkControl.Checked = _comodFiles.SiteSettings.CentralRoleControl
 
         ' Grid columns are 0 name, 1 job code, 2 parallel job code and 3 inactive flag. The hide,
         ' sort and save code all use these positions.
@@ -306,7 +306,7 @@ Public Class frmStoreRoles
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' With central role control on, at least one role is required and the dialog stays open
         ' until there is one. With it off, the roles are saved whatever the grid holds.
-        If chkControl.Value Then 'If Adding Something New Check That There Are Partial Settings
+        If chkControl.Checked Then 'If Adding Something New Check That There Are Partial Settings
             If grdRoles.usrRows.Count = 0 Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "There are no roles defined." & vbCrLf & "All roles must be defined.", MsgBoxStyle.OkOnly, Nothing)
             Else
@@ -325,7 +325,7 @@ Public Class frmStoreRoles
         ' Central role control is kept only when payroll is centralised; otherwise it is forced
         ' off and no grid rows are copied.
         If _comodFiles.GarviDex.CentralisedPayrollBureau Then
-            ThisCentralSystemToken.CentralRoleControl = chkControl.Value
+            ThisCentralSystemToken.CentralRoleControl = chkControl.Checked
         Else
             ThisCentralSystemToken.CentralRoleControl = False
         End If

@@ -32,7 +32,7 @@ Public Class frmStoreSelection
     End Sub
 
     Private Sub Me_Load(sender As Object, e As EventArgs) Handles Me.Load
-        FormTools.FormHelpers.SkinFormAndFitScreen(Me, True)
+        Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
 
         ' Setting DialogResult here closes the dialog at once; with exactly one site it closes as
         ' OK without setSiteDetails running, so no settings change.

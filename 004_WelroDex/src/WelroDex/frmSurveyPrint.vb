@@ -213,7 +213,7 @@ Public Class frmSurveyPrint
         End If
 
         ' The email is built from the survey and the picker dates, not from the rows in the grid.
-        SurveyReporting.ReportHelpers.SendSurveyReply(Me.CurrentSurvey, SendTo, False, Me.dtFromDate.Value.Date, Me.dtToDate.Value.Date)
+        SurveyReporting.ReportHelpers.Email_Outstanding_Emails(Me.CurrentSurvey, SendTo, False, Me.dtFromDate.Value.Date, Me.dtToDate.Value.Date)
     End Sub
 
     Private Sub chkGroupBySRDate_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkGroupBySRDate.CheckedChanged

@@ -25,7 +25,7 @@ Partial Public Class frmSurveySettings
     Private Sub OnFormLoad(sender As Object, e As EventArgs)
 
         LoadSurveys()
-        tabMain.TabPages.Remove(tabDeptFilter)
+        tcMain.TabPages.Remove(tpDeptFilter)
 
     End Sub
 

@@ -63,7 +63,7 @@ Partial Public Class frmSurveySettings
     Sub NewSurvey()
         Dim surveyName As String, createdBy As String
         surveyName = StringResources2.StringTable.GetMessageText(609166)
-        surveyName = FormTools.FormHelpers.PromptInput(StringResources2.StringTable.GetMessageText(611186), StringResources2.StringTable.GetMessageText(606734), surveyName)
+        surveyName = Helpers2.SkinModule.PromptInput(StringResources2.StringTable.GetMessageText(611186), StringResources2.StringTable.GetMessageText(606734), surveyName)
         ' An empty name cancels creation and nothing is added.
         If surveyName = "" Then Exit Sub
         createdBy = _comodFiles.Access.UserName
@@ -173,7 +173,7 @@ Partial Public Class frmSurveySettings
 
     Sub ClearQuestion()
 
-        pnlQuestions.Controls.Clear()
+        fpquestion.Controls.Clear()
 
     End Sub
 End Class

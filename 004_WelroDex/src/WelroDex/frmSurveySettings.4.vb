@@ -33,7 +33,7 @@ Partial Public Class frmSurveySettings
                 ' free text.
                 ThisQuestion.QuestionType = Surveys.SurveyQuestion.QuestionTypes.FreeText
 
-                If .rdMessage.Checked Then
+                If .rdReadonlyMessage.Checked Then
                     'Message question
                     ThisQuestion.QuestionType = Surveys.SurveyQuestion.QuestionTypes.Message
                     ThisQuestion.SubQuestions.Clear()
@@ -44,7 +44,7 @@ Partial Public Class frmSurveySettings
                     ThisQuestion.QuestionType = Surveys.SurveyQuestion.QuestionTypes.FreeText
                     ThisQuestion.SubQuestions.Clear()
                     ThisQuestion.MultipleOptions.Clear()
-                    ThisQuestion.MultiLineText = CBool(.rdMultiLine.Checked)
+                    ThisQuestion.MultiLineText = CBool(.chkMultiLine.Checked)
                 ElseIf .rdMultipleOptions.Checked AndAlso Not .chkMultipleSelection.Checked Then
                     'Single Choice Type question
                     ThisQuestion.QuestionType = Surveys.SurveyQuestion.QuestionTypes.SingleChoice
@@ -70,8 +70,8 @@ Partial Public Class frmSurveySettings
 
         ' Only the first control's question is passed. The other controls are saved only as far as
         ' they hang under it through SubQuestions.
-        _currentSurvey.AddSurveyQuestion(FirstQuestion)
-        LoadQuestionsForSurvey(_currentSurvey.Survey_Name)
+        _currentSurvey.AddQuestion(FirstQuestion)
+        LoadQuestionsForSurvey(_currentSurvey.Name)
         ClearQuestion()
     End Sub
 
@@ -79,7 +79,7 @@ Partial Public Class frmSurveySettings
         Dim ThisQuestion As New Surveys.SurveyQuestion
         ' The sort order is one past the count, as text: with 3 sorted questions the new one gets
         ' "4".
-        ThisQuestion.SortOrder = (_currentSurvey.SortedSurveyQuestions.Count + 1).ToString
+        ThisQuestion.Qno = (_currentSurvey.SortedSurveyQuestions.Count + 1).ToString
 
         Dim y As New ucSurveyQuestionEntry(ThisQuestion)
         ' Removing first means the handler is attached once, even if it was attached before.
@@ -111,7 +111,7 @@ Partial Public Class frmSurveySettings
         End If
 
         ' With a parent order of "2" and one existing sub-question, the new order is "2.2".
-        ThisQuestion.SortOrder = ForParent.SortOrder & "." & NewSortOrder.ToString
+        ThisQuestion.Qno = ForParent.Qno & "." & NewSortOrder.ToString
         ForParent.SubQuestions.Add(ThisQuestion)
 
         Dim y As New ucSurveyQuestionEntry(ThisQuestion)

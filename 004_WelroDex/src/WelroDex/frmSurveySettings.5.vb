@@ -69,7 +69,7 @@ Partial Public Class frmSurveySettings
 
         ' Runs before the survey is added and written, so the saved copy carries the new sequence.
         _currentSurvey.ResequenceQuestions(Nothing)
-        AddSurvey(Surveys, _currentSurvey)
+        AddSurvey(mSurveys, _currentSurvey)
         WriteSurveys()
         ' The list is reloaded after writing so the combo shows what was saved.
         LoadSurveys()
@@ -96,7 +96,7 @@ Partial Public Class frmSurveySettings
         newSurvey = _comodMain.Clone(Of Surveys.Survey)(_currentSurvey)
         newSurvey.Id = Now.ToString(StringTable.StringTable.GetMessageText(611634))
         SetSurveyName(newSurvey, GetSurveyName(_currentSurvey) & StringTable.StringTable.GetMessageText(611928))
-        Surveys.Add(newSurvey)
+        mSurveys.Add(newSurvey)
         WriteSurveys()
         LoadSurveys()
         ' Selected after LoadSurveys so the new Id is found among the reloaded items.
@@ -116,7 +116,7 @@ Partial Public Class frmSurveySettings
         uscuestion = CType(fpquestion.Controls(0), ucSurveyQuestionEntry)
         question = uscuestion.ThisQuestion
         ' A question with no text is not kept; the entry is just cleared.
-        If question.Question = vbNullString Then
+        If question.PromptText = vbNullString Then
             ClearQuestion()
             Exit Sub
         End If
@@ -194,7 +194,7 @@ Partial Public Class frmSurveySettings
             ' Questions are matched by text, so if two share the same text, ShowQuestion runs for
             ' each and the last one is left on screen.
             For x As Integer = 0 To .SurveyQuestions.Count - 1
-                If .SurveyQuestions(x).Question = question Then
+                If .SurveyQuestions(x).PromptText = question Then
                     ShowQuestion(.SurveyQuestions(x))
                 End If
             Next

@@ -149,7 +149,7 @@ Partial Public Class frmTSShiftPopup
                 Dim optAllow As List(Of ObsaTo.Core.OptAllowance.Input)
 
                 isMobile = clocks(p).IsMobile
-                Dim aClockTime As DateTime = clocks(p).Modified
+                Dim aClockTime As DateTime = clocks(p).Time
                 isMobileManual = clocks(p).IsMobileManual
                 role = If(String.IsNullOrEmpty(clocks(p).Role), "", clocks(p).Role)
                 optAllow = clocks(p).Opt
@@ -246,7 +246,7 @@ Partial Public Class frmTSShiftPopup
         If _isClockVisible Then
             ' The travel log book is fetched only when clocks are visible, for this staff member
             ' and the popup's date.
-            Dim logBook As DataTable = CType(GetSportalTravelLogBook(modSession.Username, _staffId, _forDate), DataTable)
+            Dim logBook As DataTable = CType(GetSportalTravelLogBookForStaff(modSession.Username, InputStaffCode, _forDate), DataTable)
             grdLogBook.DataSource = logBook
             grdLogBook.Cols(StringResources2.StringTable.GetMessageText(61176)).Format = StringResources2.StringTable.GetMessageText(17134)
             grdLogBook.AutoSizeCols()

@@ -12,7 +12,7 @@ Partial Public Class frmUserSetup
 
         With _comodFiles.GlobalSettings.Roster
 
-            .UseDailyNotes = modCommonFunctions.IsChecked(chkUseDailyNotes)
+            .UseDailyNotes = modCommonFunctions.IsChecked(chkDailyNotes)
 
             ' Items are matched by their display text, so the combo must be filled from these same
             ' resource texts. With no match, SortPrintedRoster keeps its clRoster default.
@@ -52,7 +52,7 @@ Partial Public Class frmUserSetup
 
             ' SelectedItem must not be Nothing here, because ToString is called on it. Both sides
             ' are upper-cased so that a difference in case still matches.
-            Select Case UCase(cbxBreakPrinting.SelectedItem.ToString)
+            Select Case UCase(cbPrintingBreaks.SelectedItem.ToString)
 
                 Case LoadResource(809776).ToUpper
                     .BreakPrint = modEnums.enmBreakPrinting.PRINT_BREAK_HOURS
@@ -65,37 +65,37 @@ Partial Public Class frmUserSetup
 
             End Select
 
-            .PercentageBudgetLoading = CSng(NumericUpDown_BudgetPercentLoading.Value)
-            .SpreadAmountAcrossBudgets = CSng(NumericUpDown_SpreadAmountAcrossBudgets.Value)
+            .PercentageBudgetLoading = CSng(updPcntLoading.Value)
+            .SpreadAmountAcrossBudgets = CSng(updSpreadAmount.Value)
             .AllowRosterUntilCloseOrRequired = chkRosterUntil.Checked
-            .EnableSearchingContextMenu = modCommonFunctions.IsChecked(chkEnableSearchingContextMenu)
-            .DoNotPrintUnassignedShiftsOnRoster = modCommonFunctions.IsChecked(chkDoNotPrintUnassignedShiftsOnRoster)
-            .PrintRosterByDay = uctPrintRosterByDay.Checked
+            .EnableSearchingContextMenu = modCommonFunctions.IsChecked(chkEnableSearching)
+            .DoNotPrintUnassignedShiftsOnRoster = modCommonFunctions.IsChecked(chkNoPrintUnassignedShifts)
+            .PrintRosterByDay = chkPrintRosterByDay.Checked
             .DayByDayDetailed = modCommonFunctions.IsChecked(chkDetailed)
             .AlwaysPrintAllStaff = modCommonFunctions.IsChecked(chkAlwaysPrintAllStaff)
             .ExtendNotes = modCommonFunctions.IsChecked(chkExtendNotes)
 
-            .PrintDailyCount = modCommonFunctions.IsChecked(chkPrintDailyCount)
+            .PrintDailyCount = modCommonFunctions.IsChecked(chkDailyCount)
 
             .SepNotesByDept = chkSepNotesByDept.Checked
 
             ' This is stored inverted: a ticked box saves False and an unticked box saves True.
-            .NoSalaryCost = chkNoSalaryCost.Checked = False
+            .NoSalaryCost = chkSalaryInCostings.Checked = False
 
-            .PrintBreaksInsteadOfDepts = modCommonFunctions.IsChecked(chkPrintBreaksInsteadofDepts)
+            .PrintBreaksInsteadOfDepts = modCommonFunctions.IsChecked(chkBreakInsteadOfDept)
 
-            .PrintTextAtBottom = uctPrintTextAtBottom.Checked
-            .TextToPrintAtBottom = txtTextToPrintAtBottom.Text
+            .PrintTextAtBottom = chkTextAtBottom.Checked
+            .TextToPrintAtBottom = txtTextAtBottom.Text
 
             .EnableRosterByEmployeeFooter = chkRosterByEmployeeFooter.Checked
-            .RosterByEmployeeFooterText = txtRosterByEmployeeFooterText.Text
+            .RosterByEmployeeFooterText = txtRosterByEmployeeFooter.Text
 
             .UseGradient = chkUseGradient.Checked
 
             .CustomHeader = chkCustomHeader.Checked
-            .CustomHeaderText = txtCustomHeaderText.Text
+            .CustomHeaderText = txtCustomHeader.Text
 
-            .CustomDeptOrder = modCommonFunctions.IsChecked(chkCustomDeptOrder)
+            .CustomDeptOrder = modCommonFunctions.IsChecked(chkCustomisedDeptOrder)
             .EnableManualTime = chkEnableManualTime.Checked
             .PrintAllDepartmentsIfShiftMatches = modCommonFunctions.IsChecked(chkPrintAllDepartmentsIfShiftMatches)
 
@@ -103,15 +103,15 @@ Partial Public Class frmUserSetup
 
             ' CInt rounds the Decimal to the nearest integer, with ties going to even, so 2.5
             ' becomes 2 and 3.5 becomes 4.
-            .MaxSplitMinutes = CInt(NumericUpDown_MaxMinutesToSplit.Value)
+            .MaxSplitMinutes = CInt(updMaxSplitMins.Value)
 
             .EnableBudgetDollarCheck = modCommonFunctions.IsChecked(chkExceedSetBudget)
 
             ' If neither radio button is checked, this falls back to inserting the leave shift,
             ' the same as the first option.
-            If radInsertLeaveShift.Checked Then
+            If rdInsertLeaveShift_Into_Roster.Checked Then
                 .WholeDay_Leave_Request_RosterLeaveAction = clGlobalSettings.clRoster.eLeaveBehaviourIntoRoster.InsertLeaveShift_Into_Roster
-            ElseIf radRemoveShiftUseLeave.Checked Then
+            ElseIf rdRemoveRosterShift_And_UseLeaveShift.Checked Then
                 .WholeDay_Leave_Request_RosterLeaveAction = clGlobalSettings.clRoster.eLeaveBehaviourIntoRoster.RemoveRosterShift_And_UseLeaveShift
             Else
                 .WholeDay_Leave_Request_RosterLeaveAction = clGlobalSettings.clRoster.eLeaveBehaviourIntoRoster.InsertLeaveShift_Into_Roster
@@ -124,7 +124,7 @@ Partial Public Class frmUserSetup
 
                 ' Two different items both map to SMS. Any other item, including no selection,
                 ' publishes by e-mail.
-                Select Case cmbPublish.SelectedItem
+                Select Case cmbPublishingOption.SelectedItem
                     Case LoadResource(813724)
                         _comodFiles.GlobalSettings.Roster.Publish = modEnums.enmRosterPublishOptions.PORTAL_ONLY
                     Case LoadResource(813736), LoadResource(813754)
@@ -146,14 +146,14 @@ Partial Public Class frmUserSetup
         ' WriteLocOpts then saves them.
         _comodSerialise.ReadLocOpts(Me, "", "")
 
-        _comodFiles.LocOpts.Roster.UseDeptColors = chkUseDeptColours.Checked
-        _comodFiles.LocOpts.Roster.DisableBGImage = modCommonFunctions.IsChecked(chkUseBGImage)
+        _comodFiles.LocOpts.Roster.UseDeptColors = chkUseRoleColors.Checked
+        _comodFiles.LocOpts.Roster.DisableBGImage = modCommonFunctions.IsChecked(chkDisableBGImage)
         _comodFiles.LocOpts.Roster.PrintTotalHours = modCommonFunctions.IsChecked(chkPrintTotalHours)
         _comodFiles.LocOpts.ShowSurnameLast = radSurnameLast.Checked
-        _comodFiles.LocOpts.MinShiftMinutes = CInt(NumericUpDown_MinShiftMinutes.Value)
+        _comodFiles.LocOpts.MinShiftMinutes = CInt(updMinShiftMins.Value)
 
         ' An unmatched item leaves CompactPrint unchanged.
-        Select Case cbxCompactPrinting.SelectedItem
+        Select Case cbCompactRosterIncludes.SelectedItem
 
             Case LoadResource(808682)
                 _comodFiles.LocOpts.Roster.CompactPrint = modEnums.enmCompactPrinting.DEPT_ROLE_TIME
@@ -170,11 +170,11 @@ Partial Public Class frmUserSetup
         End Select
 
         _comodFiles.LocOpts.Roster.ConsolidateShifts = modCommonFunctions.IsChecked(chkConsolidateShifts)
-        _comodFiles.LocOpts.Roster.UltraCompactRowsInCompactRoster = modCommonFunctions.IsChecked(chkUltraCompactRosterMode)
+        _comodFiles.LocOpts.Roster.UltraCompactRowsInCompactRoster = modCommonFunctions.IsChecked(chkMoreCompact)
         _comodFiles.LocOpts.Roster.PrintQualifications = chkPrintQualifications.Checked
 
         ' An unmatched item leaves CompactPrintingColour unchanged.
-        Select Case cbxCompactPrintingColour.SelectedItem
+        Select Case cbCompactRosterPrinting.SelectedItem
 
             Case LoadResource(270124)
                 _comodFiles.LocOpts.Roster.CompactPrintingColour = modEnums.enmCompactPrintingColour.DEFAULT_COLOUR
@@ -236,7 +236,7 @@ Partial Public Class frmUserSetup
 
         intIndex = cbSortPrintedRosterBy.Items.IndexOf(LoadResource(619120))
 
-        If uctPrintRosterByDay.Checked Then
+        If chkPrintRosterByDay.Checked Then
 
             ' The IndexOf check stops the item being added a second time.
             If intIndex = -1 Then cbSortPrintedRosterBy.Items.Add(LoadResource(619120))
@@ -256,9 +256,26 @@ Partial Public Class frmUserSetup
         End If
 
         ' The detailed by-day option is cleared whenever printing by day is off.
-        If Not uctPrintRosterByDay.Checked Then chkDetailed.Checked = False
+        If Not chkPrintRosterByDay.Checked Then chkDetailed.Checked = False
 
     End Sub
 
 End Class
+End Namespace
+
+Namespace WelroDex
+    ''' <summary>
+    ''' Small form helpers shared by the settings screens.
+    ''' </summary>
+    Friend Module modCommonFunctions
+        ''' <summary>
+        ''' Whether a tick box is ticked: a plain check box, or a group check box, which holds its
+        ''' tick in its own Checked property.
+        ''' </summary>
+        Friend Function IsChecked(ByVal box As Control) As Boolean
+            If TypeOf box Is CheckBox Then Return DirectCast(box, CheckBox).Checked
+            If TypeOf box Is uctGroupCheck Then Return DirectCast(box, uctGroupCheck).Checked
+            Return False
+        End Function
+    End Module
 End Namespace

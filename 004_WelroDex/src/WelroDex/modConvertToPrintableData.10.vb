@@ -157,7 +157,7 @@ Partial Public Module modConvertToPrintableData
         Dim LastColumn As Integer
 
         ' With no columns, LastColumn is -1 and the loop does not run.
-        LastColumn = outSection.ColumnCount - 1 'zero based accessing of columns
+        LastColumn = outSection.ColumnCount(TwoPagesWide) - 1 'zero based accessing of columns
 
         For Column = 0 To LastColumn
 

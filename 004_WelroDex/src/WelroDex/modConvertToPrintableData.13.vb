@@ -17,7 +17,7 @@ Partial Public Module modConvertToPrintableData
 
         ' AndAlso binds tighter than OrElse, so PrintOtherDepts on its own makes this True,
         ' whatever PrintBreaksInsteadOfDepts, iPrintDeptCol or the department option say.
-        Dim xPrintDept As Boolean = If(Not xPrintBreaksInsteadOfDepts AndAlso iPrintDeptCol AndAlso (_comodFiles.GarviDex.DepartmentOption <> clGarviDex.enmDeptOptions.DONT_SHOW_DEPT AndAlso _comodFiles.GarviDex.Departments.Count > 0) OrElse _comodFiles.GarviDex.PrintOtherDepts, True, False)
+        Dim xPrintDept As Boolean = If(Not xPrintBreaksInsteadOfDepts AndAlso iPrintDeptCol AndAlso (_comodFiles.GarviDex.DepartmentOption <> modEnums.enmDeptOptions.NO_DEPARTMENTS AndAlso _comodFiles.GarviDex.Departments.Count > 0) OrElse _comodFiles.GarviDex.PrintOtherDepts, True, False)
         ' Passed into AddLeaveTimesToCells and reset to xPrintDept after every printed day, so
         ' each day starts from the same value.
         Dim xFirstDayDept As Boolean = xPrintDept

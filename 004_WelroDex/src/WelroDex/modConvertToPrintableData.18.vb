@@ -481,7 +481,7 @@ Namespace WelroDex
                         ' it are centred with side borders.
                         section.ApplyColumnStyle(0, enumTextAlignment.MiddleLeft, 10, FontStyle.Regular, -1)
 
-                        For i As Integer = 1 To section.Columns(PrintTotalHours) - 1
+                        For i As Integer = 1 To section.ColumnCount(PrintTotalHours) - 1
                             section.ApplyColumnStyle(i, enumTextAlignment.MiddleCentre, 10, FontStyle.Regular, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.RIGHT)
                         Next
                         Dim PrintAtBottomOfPage As String = ""

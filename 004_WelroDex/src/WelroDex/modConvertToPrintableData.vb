@@ -396,5 +396,216 @@ Partial Public Module modConvertToPrintableData
     Friend Function ColumnCount(ByVal list As Object) As Integer
         Return DirectCast(list, ICollection).Count
     End Function
+
+    Friend Function FindEntryIndex(ByVal entries As Object, ByVal staffCode As Object) As Integer
+        Return DirectCast(entries, clClockTimes.clEntries).IndexOf(CStr(staffCode))
+    End Function
+
+    Private Function FindRowIndex(ByVal rows As Object, ByVal staffCode As Object) As Integer
+        Return DirectCast(rows, clRoster.clRows).IndexOf(CStr(staffCode))
+    End Function
+
+    ''' <summary>The day-by-day roster pages: one section per day (RosterPrintDayHead).</summary>
+    Private Sub ConvertDataRosterByDay(ByVal thePayGroup As clGroups.clPayGroup, ByVal TheDate As Date, ByVal Roster As clRoster, ByRef Report As clPrintData, ByVal DatesToPrint As List(Of String), ByVal PrintDailyNotes As Boolean, ByVal SwapStaffCodeForName As Boolean, ByVal PrintStaffNames As Boolean,
+                                       ByVal NoOfWeek As Integer, ByVal PrintRosterSplitType As Boolean, ByVal Heading As String, ByVal OnlyScheduledStaff As Boolean, ByVal DepartmentBreakColumns As Boolean, ByVal SortBy As enmRosterSortOptions, ByVal ShowBlankRows As Boolean,
+                                       ByVal PrintTotalHours As Boolean, ByVal DepartmentNotes As Boolean, ByVal SquashToOnePagePerRosterDayMode As Boolean, ByVal Staff As clStaff, ByVal SelectedDepts As List(Of String), ByVal ListOnly As Boolean)
+        RosterPrintDayHead(thePayGroup, TheDate, Roster, Report, DatesToPrint, PrintDailyNotes, SwapStaffCodeForName, PrintStaffNames, NoOfWeek, PrintRosterSplitType, Heading, OnlyScheduledStaff, DepartmentBreakColumns, SortBy, ShowBlankRows, PrintTotalHours, DepartmentNotes, SquashToOnePagePerRosterDayMode, Staff, SelectedDepts, ListOnly)
+    End Sub
+
+    Private Sub AddDayByDayRosterData(ByVal thePayGroup As clGroups.clPayGroup, ByVal TheDate As Date, ByVal Roster As clRoster, ByRef Report As clPrintData, ByVal DatesToPrint As List(Of String), ByVal PrintDailyNotes As Boolean, ByVal SwapStaffCodeForName As Boolean, ByVal PrintStaffNames As Boolean,
+                                      ByVal NoOfWeek As Integer, ByVal PrintRosterSplitType As Boolean, ByVal Heading As String, ByVal OnlyScheduledStaff As Boolean, ByVal DepartmentBreakColumns As Boolean, ByVal SortBy As enmRosterSortOptions, ByVal ShowBlankRows As Boolean,
+                                      ByVal PrintTotalHours As Boolean, ByVal DepartmentNotes As Boolean, ByVal SquashToOnePagePerRosterDayMode As Boolean, ByVal Staff As clStaff, ByVal SelectedDepts As List(Of String), ByVal ListOnly As Boolean)
+        RosterPrintDayHead(thePayGroup, TheDate, Roster, Report, DatesToPrint, PrintDailyNotes, SwapStaffCodeForName, PrintStaffNames, NoOfWeek, PrintRosterSplitType, Heading, OnlyScheduledStaff, DepartmentBreakColumns, SortBy, ShowBlankRows, PrintTotalHours, DepartmentNotes, SquashToOnePagePerRosterDayMode, Staff, SelectedDepts, ListOnly)
+    End Sub
+
+    ''' <summary>One day's cells of a staff row: the split times and break (CreateNormalSplit).</summary>
+    Private Function AddLeaveTimesToCells(ByVal pg As clGroups.clPayGroup, ByVal pt As String, ByVal breaksThisShift As Integer, ByVal splitID As Integer, ByVal actualDayName As String, ByVal dayPointer As clHoursRoster.clDay,
+                                          ByRef cdPreBreak As clPrintData.CellDetail, ByRef cdPostBreak As clPrintData.CellDetail, ByRef outReverseBackColor As Boolean, ByVal breakType As enmBreakPrinting, ByVal showHoursForBreaksWhenApplicable As Boolean, ByVal showTheseDepartmentsOnly As List(Of String)) As Boolean
+        Return CreateNormalSplit(pg, pt, breaksThisShift, splitID, actualDayName, dayPointer, cdPreBreak, cdPostBreak, outReverseBackColor, breakType, showHoursForBreaksWhenApplicable, showTheseDepartmentsOnly)
+    End Function
+
+    Private Function PrintSplitAreas(ByVal pg As clGroups.clPayGroup, ByVal pt As String, ByVal breaksThisShift As Integer, ByVal splitID As Integer, ByVal actualDayName As String, ByVal dayPointer As clHoursRoster.clDay,
+                                     ByRef cdPreBreak As clPrintData.CellDetail, ByRef cdPostBreak As clPrintData.CellDetail, ByRef outReverseBackColor As Boolean, ByVal breakType As enmBreakPrinting, ByVal showHoursForBreaksWhenApplicable As Boolean, ByVal showTheseDepartmentsOnly As List(Of String)) As Boolean
+        Return CreateNormalSplit(pg, pt, breaksThisShift, splitID, actualDayName, dayPointer, cdPreBreak, cdPostBreak, outReverseBackColor, breakType, showHoursForBreaksWhenApplicable, showTheseDepartmentsOnly)
+    End Function
+
+    Private Function HoursRowCount(ByVal rows As Object) As Integer
+        Return DirectCast(rows, System.Collections.ICollection).Count
+    End Function
+
+    ''' <summary>The role's index in the pay group for the given group, or -1.</summary>
+    Private Function FindRoleIndex(ByVal payGroup As clGroups.clPayGroup, ByVal roleName As String, ByVal groupName As String) As Integer
+        Return payGroup.IndexOfRole(roleName, groupName)
+    End Function
+
+    Private Function PeriodToString(ByVal span As Object, ByVal twentyFourHour As Boolean) As Object
+        Return DirectCast(span, clPeriod).ToString(twentyFourHour)
+    End Function
+
+    ''' <summary>The colours a cell prints in when nothing colours it: black text on white.</summary>
+    Private Function DefaultTextColour() As Color
+        Return Color.Black
+    End Function
+
+    Private Function DefaultBackColour() As Color
+        Return Color.White
+    End Function
+
+    Private Sub ApplyColours(ByVal text As Object, ByVal backColour As Color, ByVal foreColour As Color)
+        DirectCast(text, clPrintData.clTextInfo).SetColours(backColour, foreColour)
+    End Sub
+
+    Private Function SplitCount(ByVal splits As Object) As Integer
+        Return DirectCast(splits, System.Collections.ICollection).Count
+    End Function
+
+    ''' <summary>Minutes from the first time to the second (negative when the second is earlier).</summary>
+    Private Function DifferenceMinutes(ByVal fromTime As clTime, ByVal toTime As clTime) As Integer
+        Return toTime - fromTime
+    End Function
+
+    Private Function GetLongPrintedSplits(ByVal row As Object) As clMgmtRoster.clSplits
+        Return DirectCast(row, clMgmtRoster.clRow).LongPrintedSplits()
+    End Function
+
+    Private Function FindColumnIndex(ByVal payGroup As clGroups.clPayGroup, ByVal columnName As String) As Integer
+        Return payGroup.IndexOfColumn(columnName)
+    End Function
+
+    Private Function GetNameOrAlias(ByVal column As clSubmitted.clColumn) As Object
+        Return column.NameOrAlias()
+    End Function
+
+    Private Function RowCount(ByVal rows As Object) As Integer
+        Return DirectCast(rows, System.Collections.ICollection).Count
+    End Function
+
+    ''' <summary>The row's minutes in every column, in one department ("" for all).</summary>
+    Private Function SplitColumnMinutes(ByVal row As clSubmitted.clRow, ByVal department As String) As Single
+        Return row.GetSplitColumnMinutes(department)
+    End Function
+
+    Private Function IsInDepartment(ByVal staffCode As String, ByVal department As String) As Boolean
+        Return RosterRules2.StaffRosterHelpers.IsStaffInDepartment(Cloud.Session.modSession.Username, staffCode, department)
+    End Function
+
+    Private Function RowDetailCount(ByVal rows As Object) As Integer
+        Return DirectCast(rows, System.Collections.ICollection).Count
+    End Function
+
+    Private Function CellDetailCount(ByVal cells As Object) As Integer
+        Return DirectCast(cells, System.Collections.ICollection).Count
+    End Function
+
+    Private Function IifValue(ByVal condition As Boolean, ByVal whenTrue As Object, ByVal whenFalse As Object) As Object
+        Return If(condition, whenTrue, whenFalse)
+    End Function
+
+    Private Function ValToDouble(ByVal text As Object) As Double
+        Return Conversion.Val(CStr(text))
+    End Function
+
+    ''' <summary>The day's paid minutes in one role; overtime counts only when IncludeOverTime.</summary>
+    Private Function GetRoleMinutes(ByVal day As clSubmitted.clDay, ByVal roleName As String, ByVal includeOverTime As Boolean) As Integer
+        Dim minutes As Integer = 0
+        For Each split As clSubmitted.clPaidSplit In day.PaidSplits
+            If split.RoleType = roleName AndAlso (includeOverTime OrElse Not split.IsOT) Then minutes += split.Span.Minutes
+        Next
+        Return minutes
+    End Function
+
+    Private Function PeriodCount(ByVal periods As Object) As Integer
+        Return DirectCast(periods, System.Collections.ICollection).Count
+    End Function
+
+    Private Function StringListCount(ByVal list As Object) As Integer
+        Return DirectCast(list, System.Collections.ICollection).Count
+    End Function
+
+    Private Function SplitColumnMinutesByIndex(ByVal row As clSubmitted.clRow, ByVal columnIndex As Integer, ByVal department As String) As Single
+        Return row.GetSplitColumnMinutes(columnIndex, department)
+    End Function
+
+    Private Function ResolveFixedRate(ByVal column As clGroups.clColumn, ByVal siteCustomisedAward As ObsaTo.Core.CustomisedAward) As Single
+        Return AwardUtilsv2_0.modAPIAwardv2_0.GetFixedRate(column, siteCustomisedAward)
+    End Function
+
+    Private Function ResolveMultiplier(ByVal column As clGroups.clColumn, ByVal siteCustomisedAward As ObsaTo.Core.CustomisedAward) As Single
+        Return AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(column, siteCustomisedAward)
+    End Function
+
+    Private Function ComputeLoadedRate(ByVal baseRate As Single, ByVal multiplier As Single, ByVal casLoad As Object, ByVal noCasLoad As Boolean) As Single
+        If TypeOf casLoad Is ObsaTo.Core.CasLoad Then Return _comodMain.GetHourlyRateLoadedAndMultiplied(baseRate, multiplier, DirectCast(casLoad, ObsaTo.Core.CasLoad), noCasLoad)
+        Return _comodMain.GetHourlyRateLoadedAndMultiplied(baseRate, multiplier, DirectCast(casLoad, clGroups.clCasLoad), noCasLoad)
+    End Function
+
+    Private Function StringToDouble(ByVal text As Object) As Double
+        Return CDbl(text)
+    End Function
+
+    ''' <summary>Whether the staff member's wages are hidden from users who are not administrators.</summary>
+    Private Function IsEntryIncluded(ByVal staffEntry As clStaff.Entry) As Boolean
+        Return RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(staffEntry)
+    End Function
+
+    ''' <summary>Whether the staff member has a minimum of hours to be rostered.</summary>
+    Private Function IsEntryRestricted(ByVal staffEntry As clStaff.Entry) As Boolean
+        Return RosterRules2.StaffRosterHelpers.HasMinHours(staffEntry)
+    End Function
+
+    Private Function GetAdjustments(ByVal row As clSubmitted.clRow, ByVal columnIndex As Integer) As Single
+        Return row.Adjustments(columnIndex)
+    End Function
+
+    Private Function GetNameOrAltBaseRate(ByVal column As clGroups.clColumn) As Object
+        Return column.NameOrAltBaseRate()
+    End Function
+
+    Private Function GetPayGroupAt(ByVal groups As Object, ByVal periodStart As Date) As Object
+        Return DirectCast(groups, clGroups).GetPayGroupAt(periodStart)
+    End Function
+
+    ''' <summary>The time clock page of one staff member (BuildTimeClockSectionDetail).</summary>
+    Private Function BuildPayRoster(ByVal Pay As clGroups.clPayGroup, ByVal Staff As clStaff, ByVal Roster As clRoster, ByVal StartDate As Date, ByVal ClockTimes As clClockTimes, ByVal StaffCode As String, ByVal ShowRate As Boolean) As clPrintData.SectionDetail
+        Return BuildTimeClockSectionDetail(Pay, Staff, Roster, StartDate, ClockTimes, StaffCode, ShowRate)
+    End Function
+
+    Private Sub InitialiseColumns2(ByVal submitted As clSubmitted, ByVal payGroup As clGroups.clPayGroup)
+        submitted.InitialiseColumns(payGroup)
+    End Sub
+
+    ''' <summary>Drops the columns empty in every row, when the site hides empty timesheet columns.</summary>
+    Private Sub FinalisePrintData(ByVal printData As clPrintData)
+        If _comodFiles.LocOpts.Control.HideEmptyTSCols Then printData.StripEmptyColumns()
+    End Sub
+
+    ''' <summary>
+    ''' The whole-site timesheet section (BuildTimesheetSection) without a form: no payroll code
+    ''' column, no payroll-code sort and no pay group forced.
+    ''' </summary>
+    Private Function BuildPayLine(ByVal PayGroup As clGroups.clPayGroup, ByVal SelectedStaff As clStaff, ByVal PayEndDate As Date, ByVal SupTim As clSubmitted, ByVal SectionTitle As String, ByVal PayGroupName As String, ByVal IncludeTotalsCol As Boolean,
+                                  ByVal ShowJobSummary As Boolean, ByVal GroupTotalsForAllRows As Boolean, ByVal SplitCode As String, ByVal IncludeTotalsRow As Boolean, ByVal PrintRates As Boolean, ByVal AddExportPreTaxHoursTotal As Boolean,
+                                  ByVal AddExportPreTaxDollarsTotal As Boolean, ByVal AddTotalsByGroup As Boolean, ByVal AddTotalRow As Boolean) As clPrintData.SectionDetail
+        Dim uniqueStaff As New List(Of String)
+        Return BuildTimesheetSection(Nothing, PayGroup, SelectedStaff, PayEndDate, SupTim, SectionTitle, PayGroupName, IncludeTotalsCol, ShowJobSummary, GroupTotalsForAllRows, SplitCode, IncludeTotalsRow, PrintRates, AddExportPreTaxHoursTotal, AddExportPreTaxDollarsTotal, AddTotalsByGroup, AddTotalRow, False, False, uniqueStaff, False)
+    End Function
+
+    ''' <summary>One staff member's timesheet row (FormatTimesheetPrintSection).</summary>
+    Private Function GetTimesheetRowDetail(ByVal payGroup As clGroups.clPayGroup, ByVal staff As clStaff, ByVal rateDate As Date, ByVal submitted As clSubmitted, ByVal rowIndex As Integer, ByRef totalHours As Single, ByVal isNormalRoster As Boolean, ByVal staffGroup As clGroups.clGroup,
+                                           ByVal includeFinancials As Boolean, ByVal surnameFirst As Boolean, ByVal allowedToViewFinancials As Boolean, ByVal showPayrollCode As Boolean, ByVal forcePayGroup As Boolean) As clPrintData.RowDetail
+        Return FormatTimesheetPrintSection(payGroup, staff, rateDate, submitted, rowIndex, totalHours, isNormalRoster, staffGroup, includeFinancials, surnameFirst, allowedToViewFinancials, showPayrollCode, forcePayGroup)
+    End Function
+
+    ''' <summary>
+    ''' A timesheet row built from the row's element (convert_Timesheet_element_to_printable), for
+    ''' the department timesheet section.
+    ''' </summary>
+    Private Function BuildTimesheetRow(ByVal Department As clGroups.clPayGroup, ByVal Staff As clStaff, ByVal Thedate As Date, ByVal CorresspondingTimesheet As clSubmitted, ByVal Index As Integer, ByRef RunningTotalWorkedHours As Single,
+                                       ByVal ShowStaffCode As Boolean, ByVal Award As clGroups.clGroup, ByVal UseCasualLoadOnTS As Boolean, ByVal DepartmentForDeptTS As String, ByVal ShowGrossWages As Boolean, ByVal DisplayExclusiveFromHoursPaid As Boolean,
+                                       ByVal ShowDoubleHoursInRosterGroup As Boolean, ByVal DimSundaysTimesheets As Boolean, ByVal DimPublicHolTimesheets As Boolean, ByVal DimAnnualLeaveTimesheets As Boolean, ByRef TotalWorkedHoursForRow As Single,
+                                       ByRef ColumnTotals() As Single, ByRef HoursPaidTotals As Single, ByRef IncludingLeaveTotals As Single, ByVal ShowTimesheet As Boolean) As clPrintData.RowDetail
+        Return convert_Timesheet_element_to_printable(Department, Staff, Thedate, CorresspondingTimesheet, Index, RunningTotalWorkedHours, ShowStaffCode, Award, UseCasualLoadOnTS, DepartmentForDeptTS, ShowGrossWages, DisplayExclusiveFromHoursPaid,
+                                                      ShowDoubleHoursInRosterGroup, DimSundaysTimesheets, DimPublicHolTimesheets, DimAnnualLeaveTimesheets, TotalWorkedHoursForRow, ColumnTotals, HoursPaidTotals, IncludingLeaveTotals, ShowTimesheet)
+    End Function
 End Module
 End Namespace

@@ -276,6 +276,13 @@ Public Module modEnums
         SORT_BY_ROLE_THEN_FIRST_NAME
         SORT_BY_ROLE_THEN_SURNAME
         SORT_BY_START_TIME
+        ' The department sorts the day-by-day print sorts each day by (RosterPrintDayHead); no
+        ' roster setting offers them yet.
+        SORT_BY_DEPARTMENT
+        SORT_BY_DEPARTMENT_THEN_START_TIME
+        SORT_BY_DEPARTMENT_ROLECODE_ALPHABETICALLY_THEN_BY_WCUCODE
+        SORT_BY_DEPARTMENT_ROLECODE_ALPHABETICALLY_THEN_BY_SWAPPED_WCUCODE
+        SORT_BY_DEPARTMENT_ROLECODE_ALPHABETICALLY_THEN_BY_STAFF_SURNAME
     End Enum
 
     <Serializable()> _
@@ -285,6 +292,8 @@ Public Module modEnums
         PAY_BY_CLOCK_TIMES
         PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES
         PAY_BY_ROSTER_INCLUDING_EMPLOYEES_WITH_CLOCK_TIMES
+        ' UpdateDay pays plain roster times under this name.
+        PAY_BY_ROSTER_WORKED = PAY_BY_ROSTER
     End Enum
 
     <Serializable()> _
@@ -302,6 +311,10 @@ Public Module modEnums
         DEPT_TIME
         DEPT_ROLE_TIME
         TIME_ONLY
+        ' The compact print's role-first layouts (role, qualifications, time) under the names
+        ' its two printers test for.
+        TIME_AND_ROLE = ROLE_TIME
+        GROUP_DEPT_TIME = ROLE_TIME
     End Enum
 
     <Serializable()> _
@@ -311,6 +324,10 @@ Public Module modEnums
         ROLE_COLOUR
         DEPT_COLOUR
         QUALIFICATION_COLOUR
+        ' The department colouring of the compact roster grid.
+        DEPARTMENT_COLOUR = DEPT_COLOUR
+        ' Role colours where the split has a role, otherwise its department's colours.
+        ROLE_DEPT_COLOUR = 4
     End Enum
 
     <Serializable()> _
@@ -327,6 +344,8 @@ Public Module modEnums
         SITE
         DEPARTMENT
         ROLE
+        ' No proximity: clock marks keep the department and role they were given.
+        None
     End Enum
 
     <Serializable()> _
@@ -446,6 +465,12 @@ Public Module modEnums
         Add_this_to_each_week_with_any_hours
         Add_this_to_each_fortnight_with_any_hours
         Use_Units_From_Supplied_Opt_Allowance_For_role
+        ' The names clSubmitted's post-dollar pass dispatches on, for the five comparison types
+        ' its two handlers process (columns: least, most; roles: least, most, leave loading).
+        NoOvertimeRDOJudgement = Compare_and_zero_least_expensive_columns
+        Compare_penalties_and_alt_rates_with_leave_loading_and_overtime_and_RDO = Compare_and_zero_most_expensive_columns
+        Compare_penalties_and_alt_rates_with_leave_loading = Compare_penalties_and_alt_rates_in_a_role_with_columns_and_zero_least_expensive
+        Compare_penalties_and_alt_rates_with_leave_loading_and_overtime = Compare_penalties_and_alt_rates_in_a_role_with_columns_and_zero_most_expensive
     End Enum
 
     <Serializable()> _
@@ -497,6 +522,8 @@ Public Module modEnums
     Public Enum enmJobMapping
         RoleAsClassOrProject
         DeptAsClassOrProject
+        ' The MYOB job split names the first mapping by where the role goes.
+        RoleAsLocation = RoleAsClassOrProject
     End Enum
 
     <Serializable()> _

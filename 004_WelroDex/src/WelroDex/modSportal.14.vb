@@ -48,7 +48,7 @@ Partial Public Module modSportal
     Public Function CurrentUserCode() As String
 
         If _comodFiles.Access Is Nothing Then
-            Return _comodFiles.Username
+            Return Cloud.Session.modSession.Username
         End If
 
         Return _comodFiles.Access.Username
@@ -185,5 +185,9 @@ Partial Public Module modSportal
 
     End Sub
 
+    ''' <summary>The code of the site signed in to: the session's user name.</summary>
+    Public Function CurrentSiteCode() As String
+        Return SiteCodeForSportal()
+    End Function
 End Module
 End Namespace

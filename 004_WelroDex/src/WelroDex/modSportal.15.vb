@@ -89,7 +89,7 @@ Partial Public Module modSportal
             ' Each field follows the same rule. If it is set, its placeholder is replaced with the
             ' value. If not, the matching template text is removed, so unset fields are left out
             ' of the payload. Replace acts on every occurrence.
-            If ThisDayMetric.PrimarySiteSlot.IsSet Then
+            If ThisDayMetric.PrimarySite.IsSet Then
                 SQL = SQL.Replace(StringResources2.StringTable.GetMessageText(83706), ThisDayMetric.GetPrimarySite().ToString)
             Else
                 SQL = SQL.Replace(StringResources2.StringTable.GetMessageText(83742), "")
@@ -125,7 +125,7 @@ Partial Public Module modSportal
                 SQL = SQL.Replace(StringResources2.StringTable.GetMessageText(82826), "")
             End If
 
-            If ThisDayMetric.StartTimeSlot.IsSet Then
+            If ThisDayMetric.BreakStart.IsSet Then
                 SQL = SQL.Replace(StringResources2.StringTable.GetMessageText(83946), GetRosterStartTime(ThisDayMetric).ToString)
             Else
                 SQL = SQL.Replace(StringResources2.StringTable.GetMessageText(82902), "")

@@ -563,5 +563,218 @@ Partial Public Module modSportal
     Friend Function ConcatenateStrings(ByVal values As Object) As Object
         Return Global.WelroDex.frmSMSSend.ConcatStringArray(values)
     End Function
+
+    ''' <summary>Set to break into the debugger after a debug-time availability submit.</summary>
+    Private DebugMode As Boolean = False
+
+    Private Sub ClearStrings(ByVal list As Object)
+        DirectCast(list, List(Of String)).Clear()
+    End Sub
+
+    Private Function GetSportalServer() As String
+        Return WhichSportalServer
+    End Function
+
+    ''' <summary>The location the application signed in with (server, user, install code).</summary>
+    Private Function GetApplicationDefault() As Object
+        Return _comodFiles.AppCredentials
+    End Function
+
+    Private Function GetServerName(ByVal location As Object) As Object
+        Return DirectCast(location, clLocation).Server
+    End Function
+
+    Private Function HasSystemEngineerAccess(ByVal access As Object) As Boolean
+        Return DirectCast(access, clAccess).IsSystemEngineer
+    End Function
+
+    Private Function GetExceptionText(ByVal ex As Object) As String
+        Return DirectCast(ex, Exception).ToString()
+    End Function
+
+    ''' <summary>
+    ''' Runs the batched portal commands; True when the batch ran without an error reply
+    ''' (ProcessBatchCommands gives True on errors).
+    ''' </summary>
+    Private Function RunBatchCommands() As Boolean
+        Return Not ProcessBatchCommands()
+    End Function
+
+    Private Function ExecuteLeaveRequestAction(ByVal api As Object, ByVal parentForm As Form, ByVal reqId As String, ByVal whoApproved As Object, ByVal actionStr As String, ByVal comments As String, ByVal approvalComments As String, ByVal batchThis As Boolean) As Object
+        Return DirectCast(api, clsSportalAPI).ActionLeaveRequest(parentForm, reqId, CStr(whoApproved), actionStr, comments, approvalComments, batchThis)
+    End Function
+
+    Private Function ConvertAvailabilityEntry(ByVal entry As Object) As Object
+        Return Global.WelroDex.AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.ConvertFromEntry(DirectCast(entry, clAvailability.Entry))
+    End Function
+
+    Private Function UpdateUnavailability(ByVal action As WelroDex.SportalRestAPI.rest_modSportal_Availability.eAvailUpdateAction, ByVal siteCode As String, ByVal staffCode As String, ByVal startIndex As Integer, ByVal whoChanged As Object, ByVal item As ObsaTo.Core.AvailabilityItem) As Boolean
+        Return WelroDex.SportalRestAPI.rest_modSportal_Availability.UpdateUnavailabilityToSportal(action, siteCode, staffCode, startIndex, CStr(whoChanged), item)
+    End Function
+
+    Private Function CountAvailabilityEntries(ByVal availability As Object) As Integer
+        Return DirectCast(availability, System.Collections.ICollection).Count
+    End Function
+
+    ''' <summary>Sends one SQL command to the portal (the single-update availability line).</summary>
+    Private Function IsSiteCodeValid(ByVal sql As String) As Boolean
+        Return ExecuteSqlCommand(sql)
+    End Function
+
+    Private Function QuoteValue(ByVal value As String) As String
+        Return Squote(value)
+    End Function
+
+    Private Function GetSessionState() As clsSqlConnection
+        Return New clsSqlConnection
+    End Function
+
+    Private Function SortPubHols(ByVal pubHols As Object, ByVal oldestFirst As Boolean) As Object
+        DirectCast(pubHols, clPubHols).Sort(oldestFirst)
+        Return pubHols
+    End Function
+
+    Private Function DateRangesOverlap(ByVal firstStart As Date, ByVal firstEnd As Date, ByVal secondStart As Date, ByVal secondEnd As Date) As Boolean
+        Return DateRangesIntersect(firstStart, firstEnd, secondStart, secondEnd)
+    End Function
+
+    Private Function GetSportalTable2(ByVal sql As String) As DataTable
+        Return Get_SportalTable(sql)
+    End Function
+
+    Private Function GetEnumName(ByVal enumType As Type, ByVal value As Object) As String
+        Return [Enum].GetName(enumType, value)
+    End Function
+
+    Private Function Execute(ByVal sql As String) As Boolean
+        Return ExecuteSqlCommand(sql)
+    End Function
+
+    ''' <summary>Runs a portal SQL query; Nothing when the reply is not a table.</summary>
+    Private Function Run_SportalQuery(ByVal sql As String) As DataTable
+        Dim api As New clsSportalAPI(WhichSportalServer, True, 600000)
+        Return TryCast(api.RunAPIQuery(sql, clsSportalAPI_Base.eApiCallType.SQLQuery, clsSportalAPI_Base.eReturnAs.VbDatatable, 2), DataTable)
+    End Function
+
+    Private Sub AddShiftMinutes(ByVal shift As Object, ByVal split As Object, ByVal cameFromPreviousDay As Boolean)
+        DirectCast(shift, modSubmitted.clShiftStruct).AddMinutes(DirectCast(split, clSubmitted.clPaidSplit), cameFromPreviousDay)
+    End Sub
+
+    Private Function IsSiteUsingPortal(ByVal siteCode As String) As Boolean
+        Return SiteUsingPortal(siteCode)
+    End Function
+
+    ''' <summary>
+    ''' Sends the roster change emails for whichever roster version is given: one to each staff
+    ''' member whose roster changed, and one summary to the managers' list.
+    ''' </summary>
+    Public Sub Send_RosterChangeEmail(ByVal mRosterOrig As clRoster, ByVal mRoster As clRoster, ByVal mRosterAPIOrigv1_0 As SolriNia.Core.Roster, ByVal mRosterAPIv1_0 As SolriNia.Core.Roster, ByVal mRosterAPIOrigv2_0 As ObsaTo.Core.Roster, ByVal mRosterAPIv2_0 As ObsaTo.Core.Roster, ByVal CloudStaff As clStaff, ByVal StaffAPI As ObsaTo.Core.StaffList, ByVal BeingDeleted As Boolean)
+        SendRosterChangeEmails_MultiRosters(mRosterOrig, mRoster, mRosterAPIOrigv1_0, mRosterAPIv1_0, mRosterAPIOrigv2_0, mRosterAPIv2_0, CloudStaff, StaffAPI, BeingDeleted)
+        SendRosterChangeEmails_SingleRoster(mRosterOrig, mRoster, mRosterAPIOrigv1_0, mRosterAPIv1_0, mRosterAPIOrigv2_0, mRosterAPIv2_0, CloudStaff, StaffAPI, BeingDeleted)
+    End Sub
+
+    Private Function ResolveFullSiteName(ByVal settings As Object, ByVal siteName As Object) As String
+        Return DirectCast(settings, clGarviDexSettings).GetFullSiteName(CStr(siteName))
+    End Function
+
+    Private Function CountSortedItems(ByVal list As Object) As Integer
+        Return DirectCast(list, System.Collections.ICollection).Count
+    End Function
+
+    Private Function ConvertStaffEntry(ByVal entry As Object) As String
+        Return RosterRules2.StaffRosterHelpers.GetEntryEmail(DirectCast(entry, clStaff.Entry))
+    End Function
+
+    Private Function IsValidEmailAddress(ByVal email As Object, ByVal blankIsValid As Boolean) As Boolean
+        Return Utils.ValidEmail(CStr(email), blankIsValid)
+    End Function
+
+    Private Function EncodeHtml(ByVal text As Object) As String
+        Return System.Net.WebUtility.HtmlEncode(CStr(text))
+    End Function
+
+    ''' <summary>The HTML roster one staff member is mailed: their rows under the site's name.</summary>
+    Private Function MailRoster(ByVal siteNameHtml As Object, ByVal staffName As String, ByVal weekStart As Date, ByVal rows As List(Of clRoster.clRow), ByVal useDepartments As Boolean) As String
+        Return GetEmailText(staffName, CStr(siteNameHtml), weekStart, rows, useDepartments)
+    End Function
+
+    Private Sub SendEmailsViaSportal(ByVal emailTo As String, ByVal emailFrom As String, ByVal subject As String, ByVal body As String, ByVal disableChangesToDataOnServer As Boolean)
+        Send_Emails_ViaSportal(emailTo, emailFrom, subject, body, disableChangesToDataOnServer)
+    End Sub
+
+    Private Function ExecuteSql(ByVal sql As Object) As Boolean
+        Return ExecuteSqlCommand(CStr(sql))
+    End Function
+
+    ''' <summary>The HTML frame of the roster change summary (hidden text).</summary>
+    Private Function GetSportalContext() As String
+        Return GetStaticText()
+    End Function
+
+    Private Function SplitWithOptions(ByVal text As String, ByVal separators As String(), ByVal options As StringSplitOptions) As String()
+        Return If(text, "").Split(separators, options)
+    End Function
+
+    ''' <summary>True when the portal answers a call with text rather than an error.</summary>
+    Private Function IsApiAvailable(ByVal api As Object) As Boolean
+        Try
+            Dim reply As Object = DirectCast(api, clsSportalAPI).RunAPIQuery("", clsSportalAPI_Base.eApiCallType.EndPoint, clsSportalAPI_Base.eReturnAs.TabString, 0)
+            Return reply IsNot Nothing AndAlso Not TypeOf reply Is Exception
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    Private Function EncodeUrl(ByVal text As Object) As String
+        Return Uri.EscapeDataString(If(CStr(text), ""))
+    End Function
+
+    ''' <summary>
+    ''' The recently used reports of one user on the listed sites; [OnlyAdmin] drops the reports
+    ''' kept for administrators when the user is not a system engineer.
+    ''' </summary>
+    Private Const _GetRecentlyUsedReports_SQL As String =
+        "SELECT RU.*" & vbCrLf &
+        "FROM RecentlyUsedReports RU" & vbCrLf &
+        "WHERE RU.ForUser = '[ForUser]'" & vbCrLf &
+        "  AND RU.SiteCode IN [SiteList]" & vbCrLf &
+        "  [OnlyAdmin]"
+
+    ''' <summary>The Saturdays and Sundays from FromDate to ToDate, both ends counted.</summary>
+    Private Function CountWeekends(ByVal fromDate As Date, ByVal toDate As Date) As Integer
+        Dim count As Integer = 0
+        Dim day As Date = fromDate.Date
+        While day <= toDate.Date
+            If day.DayOfWeek = DayOfWeek.Saturday OrElse day.DayOfWeek = DayOfWeek.Sunday Then count += 1
+            day = day.AddDays(1)
+        End While
+        Return count
+    End Function
+
+    ' The values the sales upload puts in place of each set field of a day's record; each
+    ' reads the field whose IsSet was checked.
+    Private Function GetRosterTotal(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).GetShiftStart()
+    End Function
+
+    Private Function GetRosterStartTime(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).GetBreakStart()
+    End Function
+
+    Private Function GetRosterEndTime(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).GetBreakEnd()
+    End Function
+
+    Private Function GetRosterBreakTime(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).GetSupervisor()
+    End Function
+
+    Private Function GetRosterPay(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).GetRate()
+    End Function
+
+    Private Function GetRosterAllowance(ByVal target As Object) As Object
+        Return DirectCast(target, Roster2.RosterRecord).GetLocation()
+    End Function
 End Module
 End Namespace

@@ -78,7 +78,7 @@ Partial Class uctPays
     ''' Runs when the user switches day tabs. The hours tab fills the summary list, and any other
     ''' tab rebuilds the roster strips and raises DateSelected.
     ''' </summary>
-    Public Sub tbcPays_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs)
+    Public Sub tbcPays_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles tbcPays.Selecting
         ' Outside capture, nothing happens when no tab is selected.
         If Not AppSettings.ControlHelpers.CaptureInProgress AndAlso tbcPays.SelectedTab Is Nothing Then
             Exit Sub

@@ -22,7 +22,7 @@ Partial Friend Class uctPays
 
 #Region " Methods "
 
-  Private Sub uctPays_Resize(sender As Object, e As EventArgs)
+  Private Sub uctPays_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
     Dim iShifts As Integer
     Dim iMaxShifts As Integer
@@ -235,7 +235,7 @@ Partial Friend Class uctPays
 
   End Sub
 
-  Private Sub txtNotes_DoubleClick(sender As Object, e As EventArgs)
+  Private Sub txtNotes_DoubleClick(sender As Object, e As EventArgs) Handles txtNotes.DoubleClick
 
     MessageDialogs.MessageBoxCompat.ShowMessage(Me.ParentForm, txtNotes.Text, MsgBoxStyle.OkOnly, Nothing)
 

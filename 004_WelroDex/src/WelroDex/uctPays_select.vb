@@ -9,7 +9,7 @@ Namespace WelroDex
 Partial Friend Class uctPays
     Inherits System.Windows.Forms.UserControl
 
-    Private Sub grpDay_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles grpDay.Paint
+    Private Sub grpDay_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles _grpDay.Paint
         If mbIniting Then Exit Sub
 
         Dim g = e.Graphics
@@ -51,7 +51,7 @@ Partial Friend Class uctPays
     End Sub
 
 
-    Private Sub radHours_CheckedChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
+    Private Sub radHours_CheckedChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles radHours.CheckedChanged
         ' Check changes made before initialisation finishes neither repopulate nor save the view
         ' choice.
         If mbInitialised Then
@@ -73,7 +73,7 @@ Partial Friend Class uctPays
         End If
     End Sub
 
-    Private Sub radTimes_CheckedChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
+    Private Sub radTimes_CheckedChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles radTimes.CheckedChanged
         If mbInitialised Then
             If radTimes.Checked Then
                 If mTSStaff Is Nothing Then
@@ -89,7 +89,7 @@ Partial Friend Class uctPays
         End If
     End Sub
 
-    Private Sub uctPays_Paint(sender As Object, e As PaintEventArgs)
+    Private Sub uctPays_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         If IsComponentValid(Me) Then Exit Sub
         If Not Helpers2.SkinModule.IsSkinReady Then Exit Sub
         Dim oTheme As clsSkin2.clTheme = Helpers2.SkinModule.CreateTheme()

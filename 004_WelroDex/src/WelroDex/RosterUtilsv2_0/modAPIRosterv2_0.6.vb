@@ -251,7 +251,7 @@ Partial Public Module modAPIRosterv2_0
                                         If SiteSettings.Allowances.IndexOf(.Splits.Item(K).Role) = -1 Then
                                             .Splits.Item(K).Role = ""
                                         End If
-                                    ElseIf Not IsTemplateorRotating AndAlso Not WasTerminatedOnDay( _
+                                    ElseIf Not IsTemplateorRotating AndAlso Not IsRoleDayApplicable( _
                                         StartDate, I, clgrp, idxRole, .Splits.Item(K)) Then
 
                                         ' Outside templates and rotating rosters, a role the group
@@ -423,7 +423,7 @@ Partial Public Module modAPIRosterv2_0
                                 If SiteSettings.Allowances.IndexOf(.Splits.Item(K).Role) = -1 Then
                                     .Splits.Item(K).Role = ""
                                 End If
-                            ElseIf Not IsTemplateorRotating AndAlso Not WasTerminatedOnDay( _
+                            ElseIf Not IsTemplateorRotating AndAlso Not IsRoleDayApplicable( _
                                 StartDate, iDay, clgrp, idxRole, _
                                 .Splits.Item(K)) Then
 

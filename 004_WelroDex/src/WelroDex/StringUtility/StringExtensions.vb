@@ -79,5 +79,28 @@ Public Module StringExtensions
         Return sItem
 
     End Function
+    ''' <summary>
+    ''' Undoes Encrypt: the Base64 text is decrypted with the AES key and IV derived from Key and
+    ''' the same salt, and read back as UTF-16 text. A wrong key throws CryptographicException.
+    ''' </summary>
+    <Extension()>
+    Public Function Decrypt(ByVal Item As String, ByVal Key As String) As String
+        Dim cipherBytes As Byte() = Convert.FromBase64String(Item)
+        Decrypt = ""
+
+        Using decryptor As Aes = Aes.Create()
+            Dim pdb As Rfc2898DeriveBytes = New Rfc2898DeriveBytes(Key, New Byte() {&H53, &H41, &H4C, &H54, &H50, &H4C, _
+                &H41, &H43, &H45, &H48, &H4F, &H4C, &H44})
+            decryptor.Key = pdb.GetBytes(32)
+            decryptor.IV = pdb.GetBytes(16)
+            Using ms As MemoryStream = New MemoryStream()
+                Using cs As CryptoStream = New CryptoStream(ms, decryptor.CreateDecryptor(), CryptoStreamMode.Write)
+                    cs.Write(cipherBytes, 0, cipherBytes.Length)
+                    cs.Close()
+                End Using
+                Decrypt = System.Text.Encoding.Unicode.GetString(ms.ToArray())
+            End Using
+        End Using
+    End Function
 End Module
 End Namespace
