@@ -208,6 +208,16 @@ Partial Public Class Core
       mtEndDate = EndDate.Date
     End Sub
 
+    ''' <summary>Orders clock weeks by end date, earliest first (for List.Sort).</summary>
+    Public Shared Function SortByEndDate(ByVal x As ClockTimes, ByVal y As ClockTimes) As Integer
+      Return x.mtEndDate.CompareTo(y.mtEndDate)
+    End Function
+
+    ''' <summary>Orders clock weeks by end date, latest first (for List.Sort).</summary>
+    Public Shared Function SortByEndDate_Descending(ByVal x As ClockTimes, ByVal y As ClockTimes) As Integer
+      Return y.mtEndDate.CompareTo(x.mtEndDate)
+    End Function
+
     ''' <summary>
     ''' Same d/M/yy format as ClockTimesDetail, so both show a period the same way in lists.
     ''' </summary>

@@ -670,6 +670,20 @@ Partial Public Class Core
         top_up_days_each_year_worked
         state_based_accrue_weeks_per_year_worked 'VIC
         nz_accrue_fixed_weeks_per_year_worked
+        ' The bases below are named by the program's accrual code; they follow the numbered ones.
+        accrue_fixed_days_per_month_and_date
+        accrue_fixed_days_per_year
+        accrue_fixed_days_per_year_worked_from_date
+        au_accrue_four_weeks_rate
+        au_accrue_four_weeks_rate_first_year
+        nz_accrue_by_days_per_annum
+        nz_accrue_fixed_days_per_year
+        nz_accrue_fixed_days_per_year_worked
+        nz_accrue_fixed_hours_per_year
+        nz_accrue_fixed_weeks_per_year
+        nz_accrue_weeks_per_week_up_to_limit
+        nz_accrue_weeks_per_year_worked
+        uk_statutory
     End Enum
 
     ''' <summary>
@@ -680,11 +694,17 @@ Partial Public Class Core
     <System.Serializable(), System.Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True), Flags()> Public Enum AllowancePromptType
         Yes_Or_No
         Number_Input
+        ' Prompt types the program's allowance code also handles.
+        On_Off
+        Duration
     End Enum
     <System.Serializable(), System.Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True), Flags()> Public Enum AllowanceVisibility
         Do_Not_Show_When_Clocking
         On_Clock_In
         On_Clock_Out
+        ' Shown on both clock in and clock out (On_Clock_In Or On_Clock_Out); the program's import of
+        ' optional allowances creates entries with it.
+        Yes_All
     End Enum
 
     <System.Serializable(), System.Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True), Flags()> Public Enum ApplicTimeType

@@ -140,6 +140,19 @@ Partial Friend Module SportalHelpers
         Next
         Return sb.ToString()
     End Function
+    ''' <summary>
+    ''' Which onboarding records a staff lookup reads: all of them, or only those by status, or
+    ''' the record found by PIN, email or staff code.
+    ''' </summary>
+    Public Enum StaffLookupMode
+        All
+        IsNew
+        InProgress
+        Completed
+        ByPin
+        ByEmail
+        ByStaffCode
+    End Enum
     Public Function LoadStaffInfo(staffCode As String, mode As StaffLookupMode, siteCode As String, addSuffix As Boolean) As OnBoardingStaffInfo
         Dim staffInfo As OnBoardingStaffInfo = Nothing
         Dim st_Sq As String = ""

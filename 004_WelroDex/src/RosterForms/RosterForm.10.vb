@@ -118,7 +118,7 @@ Partial Friend Class RosterForm
         ' entry.
         _comodSerialise.ReadAvailability(Me, False, False, True)
         oPrintRoster = modAPIRosterv2_0.ConvertToclRosterForPrinting(dRosterStart, oApiRoster)
-        RosterHelpers.StoreRosters.Add(New RosterHelpers.RosterEntry(sSiteName, oPrintRoster, _comodFiles.Avail, oStaff))
+        RosterHelpers.RosterEntries.Add(New RosterHelpers.RosterEntry(sSiteName, oPrintRoster, _comodFiles.Avail, oStaff))
 
     End Sub
 

@@ -85,9 +85,9 @@ Partial Class RosterForm
 
                                 ' The differences are taken against the copy loaded here, and they
                                 ' are computed before SetPublishedRoster runs.
-                                rstPublished = CType(LoadPublishedRoster(Username, GetRosterStartDate(_currentRoster2), True), ObsaTo.Core.Roster)
+                                rstPublished = CType(LoadPublishedRoster(WelroDex.Cloud.Session.modSession.Username, GetRosterStartDate(_currentRoster2), True), ObsaTo.Core.Roster)
                                 srtDepts = RosterComparison.GetRosterDifferencesV2_1(rstPublished, _currentRoster2, Access.AccessibleDepartments())
-                                modRosterPublishing.SetPublishedRoster(Username, _currentRoster2, strArAllDepts, Nothing)
+                                modRosterPublishing.SetPublishedRoster(WelroDex.Cloud.Session.modSession.Username, _currentRoster2, strArAllDepts, Nothing)
                                 RosterHelpers.PublishRosterChanges(rstPublished, _currentRoster2, strArAllDepts)
 
                                 ' Has the list of rostered staff changed?
@@ -102,7 +102,7 @@ Partial Class RosterForm
                                     Next
                                     If strArRosteredDeptsList.Count > 0 Then
                                         ' blnIsPublished is always True at this point.
-                                        modRosterPublishing.SendPushNotificationRosterPublished(Username, GetRosterStartDate(_currentRoster2), GarviDex.FortnightlyRoster, blnIsPublished, modRosterPublishing.RosterPushWhat.Staff, strArRosteredDeptsList)
+                                        modRosterPublishing.SendPushNotificationRosterPublished(WelroDex.Cloud.Session.modSession.Username, GetRosterStartDate(_currentRoster2), GarviDex.FortnightlyRoster, blnIsPublished, modRosterPublishing.RosterPushWhat.Staff, strArRosteredDeptsList)
                                     End If
                                 End If
                             End If
@@ -110,7 +110,7 @@ Partial Class RosterForm
                     End If
                 End If
 
-                modSportal.SendFinalisedRosters(Username, FinalisedRosters)
+                modSportal.SendFinalisedRosters(WelroDex.Cloud.Session.modSession.Username, FinalisedRosters)
                 MessageBoxCompat.ShowMessage(Me, CStr(LoadResourceString(779076)), MsgBoxStyle.OkOnly, Nothing)
 
             Case enumRosterType.ROTATING_ROSTER

@@ -16,7 +16,7 @@ Partial Friend Class RosterForm
 
         ' The access object is cloned only on the first site change and reused after that, so
         ' every later check works on this form's own copy.
-        If _access Is Nothing Then _access = _comodFiles.Access.Clone()
+        If _access Is Nothing Then _access = _comodMain.Clone(Of clAccess)(_comodFiles.Access)
         ' If the user cancels saving pending changes, nothing switches, including the site
         ' selection.
         If Not ConfirmSaveChanges() Then Exit Sub
@@ -91,7 +91,7 @@ Partial Friend Class RosterForm
             frm.calStartDate.SelectionRange.Start = selDate
             frm.pnlStep1.Visible = False
             frm.pnlStep2.Visible = True
-            frm.btnPrevious.Visible = False
+            frm.btnPrev.Visible = False
             frm.btnNext.Visible = False
             frm.btnCreate.Enabled = True
             frm.ShowDialog(Me)
@@ -120,7 +120,7 @@ Partial Friend Class RosterForm
         SyncRosters()
         ' Leave is loaded for the whole calendar year of the roster date.
         _comodMain.LoadLeaveDates(App.RosterHelpers.CurrentStaff, Nothing, CStr(selDate.Year), False, False)
-        ctlLeave.PopulateLeave()
+        mRosterControl.populateLeave()
     End Sub
 
     Private Sub OnRefreshRequested(sender As Object, e As System.EventArgs)
@@ -131,7 +131,7 @@ Partial Friend Class RosterForm
         If Not ConfirmSaveChanges() Then Exit Sub
 
         If _hoursForm IsNot Nothing Then _hoursForm.Close()
-        lnkStatus.Text = ""
+        lblLastModified.Text = ""
         lblPublished.Text = ""
         App.RosterHelpers.IsLocked = False
 
@@ -148,7 +148,7 @@ Partial Friend Class RosterForm
             CStr(My.Application.Info.Version.Revision) & StringTable.StringTable.GetMessageText(44902) &
             App.RosterHelpers.DefaultSiteName & StringTable.StringTable.GetMessageText(16844)
 
-        radEmployees.Checked = True
+        radRoster.Checked = True
         ApplyThemeAndLayout()
         DeleteRosterFile(False)
         ' Loading is cleared only after the layout and file steps above have finished.
@@ -160,14 +160,14 @@ Partial Friend Class RosterForm
 
         ' Styling runs before the Checked test, so the radio being unchecked also returns to
         ' regular text.
-        HighlightRadioButton(radEmployees)
+        HighlightRadioButton(radRoster)
 
-        If Not radEmployees.Checked Then Exit Sub
+        If Not radRoster.Checked Then Exit Sub
         _currentFilter = StringTable.StringTable.GetMessageText(619104)
 
         ' Only when all departments are in use does it go beyond recording the filter name.
         If Not _allDepartments Then Exit Sub
-        If radEmployees.Checked Then GetRosterControl().RaisePrintSortDateVisibility()
+        If radRoster.Checked Then GetRosterControl().RaiseSetPrintAndSortAndDateVisibilityEvent()
         If _allDepartments Then
             GetRosterControl().NewDepartmentFilter = _selectedDepartments
             LoadSiteOptions()

@@ -35,15 +35,15 @@ Namespace RosterForms
                 ' plus 6 otherwise, so 14 or 7 days inclusive. For example, a start on day 0 ends
                 ' on day 6.
                 RosterBridge.GetAdjacentRosterDays(Me, RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), previousDay, nextDay, previousDayV1, nextDayV1, previousDayV2, nextDayV2, True)
-                RefreshBoundaryDays(ctlRosterView, previousDayV2, nextDayV2)
+                RefreshBoundaryDays(ctlRosterAPIv2_0, previousDayV2, nextDayV2)
             End If
 
             ' Call this after any roster field is reassigned, because the panels are handed the
             ' references passed here.
             ctlRosterAPIv2_0.UpdateRosterObjectRef(_currentRoster2, _submittedRoster, _timesheet)
-            uctBudget1.UpdateRosterObjectRef(_currentRoster, _legacyRoster, _currentRoster2, _submittedRoster)
+            ctlBudget.UpdateRosterObjectRef(_currentRoster, _legacyRoster, _currentRoster2, _submittedRoster)
             ctlPays.UpdateRosterObjectRef(_currentRoster, _legacyRoster, _currentRoster2)
-            uctSales.UpdateRosterObjectRef(_currentRoster, _legacyRoster, _currentRoster2)
+            ctlSales.UpdateRosterObjectRef(_currentRoster, _legacyRoster, _currentRoster2)
         End Sub
 
         Public Sub SyncSenderState(ByVal sender As Object)
@@ -67,7 +67,7 @@ Namespace RosterForms
             If SkinModule.IsSkinReady Then
                 Me.SetBounds(-5000, -5000, 0, 0)
             End If
-            SetTabControl(Me, ctlRosterView)
+            SetTabControl(Me, ctlRosterAPIv2_0)
 
             Dim screenRect As Rectangle = Screen.AllScreens(0).Bounds
 
@@ -81,8 +81,8 @@ Namespace RosterForms
 
             GetRosterControl().Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             ctlPays.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
-            uctBudget1.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
-            uctSales.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
+            ctlBudget.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
+            ctlSales.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
 
             If Not ControlHelpers.CaptureInProgress Then
                 ApplyThemeAndLayout()
@@ -96,7 +96,7 @@ Namespace RosterForms
             DirectCast(progressForm, ProgressDlg).ShowDialog()
 
             AddHandler cboSort.DropDown, AddressOf OnComboDropDown
-            AddHandler cboFilter.DropDown, AddressOf OnComboDropDown
+            AddHandler ComboBox1.DropDown, AddressOf OnComboDropDown
 
             ' The session source is closed and then cleared, so it is closed at most once.
             If RosterHelpers.SessionSource IsNot Nothing Then
@@ -114,7 +114,7 @@ Namespace RosterForms
 
             ' user must have access to see financial info
             If Not IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_FINANCIALS) Then
-                uctBudget1.DisableFinancials()
+                ctlBudget.DisableFinancials()
             End If
 
             Me.Enabled = True

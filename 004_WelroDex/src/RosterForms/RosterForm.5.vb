@@ -96,8 +96,8 @@ Partial Friend Class RosterForm
 
         ClearListItems(GetChecklistItems(UctComboboxChecklist1))
         _addedDepartments = New List(Of String)
-        uctBudget.AllDepartments = New List(Of String)
-        uctPays.AllDepartments = New List(Of String)
+        ctlBudget.AllDepartments = New List(Of String)
+        ctlPays.AllDepartments = New List(Of String)
         _departmentsLoading = False
 
         For iCounter = 0 To GetDepartmentCount(_comodFiles.GarviDex.Departments) - 1
@@ -119,13 +119,13 @@ Partial Friend Class RosterForm
                 OrElse _comodFiles.LocOpts.Roster.AllDepartmentsSelected Then
                 CType(GetChecklistItems(UctComboboxChecklist1), CheckedListBox.ObjectCollection).Add(sDeptName, True)
                 _addedDepartments.Add(sDeptName)
-                uctBudget.AllDepartments.Add(sDeptName)
-                uctPays.AllDepartments.Add(sDeptName)
+                ctlBudget.AllDepartments.Add(sDeptName)
+                ctlPays.AllDepartments.Add(sDeptName)
             ElseIf _comodFiles.LocOpts.Roster.LastSelectedDepartments.Contains(sDeptName) Then
                 AddCheckedItem(UctComboboxChecklist1.Items, sDeptName, True)
                 _addedDepartments.Add(sDeptName)
-                uctBudget.AllDepartments.Add(sDeptName)
-                uctPays.AllDepartments.Add(sDeptName)
+                ctlBudget.AllDepartments.Add(sDeptName)
+                ctlPays.AllDepartments.Add(sDeptName)
             Else
                 ' Unchecked departments are listed but not added to the budget or pays department
                 ' lists.
@@ -190,13 +190,13 @@ Partial Friend Class RosterForm
             GetRosterControl().NewDepartmentFilter = _selectedDepartments
         End If
         If IsRadioChecked(radPays) Then
-            uctPays.NewDepartmentFilter = _selectedDepartments
+            ctlPays.NewDepartmentFilter = _selectedDepartments
         End If
         If IsRadioChecked(radBudget) Then
-            uctBudget.SetDepartmentFilter(_selectedDepartments, False)
+            ctlBudget.SetDepartmentFilter(_selectedDepartments, False)
         End If
         If radSales.Checked Then
-            uctSales.SetDepartmentFilter(_selectedDepartments)
+            ctlSales.SetDepartmentFilter(_selectedDepartments)
         End If
 
         RefreshDeleteButton()

@@ -157,7 +157,7 @@ Namespace RosterForms
                         BlockRefreshCalls(GetRosterControl())
 
                         If Access.LoadAllSites Then
-                            App.RosterHelpers.DateList = New List(Of App.RosterHelpers.RosterEntry)
+                            App.RosterHelpers.RosterEntries = New List(Of App.RosterHelpers.RosterEntry)
                             RunSiteSync(.SelectedStartDate)
                         End If
 

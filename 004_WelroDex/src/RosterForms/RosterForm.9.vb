@@ -49,14 +49,14 @@ Namespace RosterForms
                         UnblockRefreshCalls(GetFormInstance(Me), False)
                         Exit Sub
                     End If
-                    RosterHelpers.CurrentStaff = _comodFiles.StaffAPI.Staff
+                    RosterHelpers.CurrentStaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(_comodFiles.StaffAPI)
                 Else
                     Dim dayConfirmed As New List(Of Boolean)
                     If Not RosterUtilsv2_0.modAPIRosterv2_0.ReadWithStaffAndSubmittedFlags(CType(Me.Parent, Form), modSession.Username, RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), StaffRoster, _currentRoster2, _comodFiles.StaffAPI, dayConfirmed, False) Then
                         GetRosterControl().UnblockCallsToRefreshMe(False)
                         Exit Sub
                     End If
-                    RosterHelpers.CurrentStaff = _comodFiles.StaffAPI.Staff
+                    RosterHelpers.CurrentStaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(_comodFiles.StaffAPI)
 
                     _submittedRoster = New clSubmitted
                     _timesheet = New ObsaTo.Core.Timesheet(RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)))
@@ -76,7 +76,7 @@ Namespace RosterForms
                 If _comodFiles.Access.LoadAllSites Then
                     ' A fresh list is created so that results from an earlier roster date do not
                     ' mix with this sync.
-                    RosterHelpers.AllSitesRosters = New List(Of RosterHelpers.RosterEntry)
+                    RosterHelpers.RosterEntries = New List(Of RosterHelpers.RosterEntry)
                     RunSiteSync(RosterHelpers.RosterDate)
                 End If
 

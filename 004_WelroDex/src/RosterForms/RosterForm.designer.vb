@@ -10,8 +10,9 @@ Partial Class RosterForm
     Public WithEvents btnClose As System.Windows.Forms.Button
     Public WithEvents btnSave As System.Windows.Forms.Button
     Public WithEvents radBudget As System.Windows.Forms.RadioButton
-    Public WithEvents fbdSelect As System.Windows.Forms.FolderBrowserDialog
-    Public WithEvents tmrCloseMe As System.Windows.Forms.Timer
+    Public WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Public WithEvents tmrClose As System.Windows.Forms.Timer
+    Public WithEvents tmrStatus As System.Windows.Forms.Timer
     Public WithEvents ctlPays As WelroDex.uctPays
     Public WithEvents ctlBudget As WelroDex.uctBudget
     Public WithEvents tmrUpdate As Global.System.Windows.Forms.Timer

@@ -273,11 +273,8 @@ Partial Friend Class RosterEditor
         Return Global.WelroDex._comodFiles.GlobalSettings.Roster.RepublishOptional
     End Function
 
-    ''' <summary>True when the staff member with this code belongs to the department.</summary>
     Friend Shared Function StaffInDepartment(ByVal staffCode As String, ByVal department As String) As Boolean
-        Dim staffIndex As Integer = Global.WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(Global.WelroDex._comodFiles.StaffAPI, staffCode, True)
-        If staffIndex = -1 Then Return False
-        Return Global.WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.IsInDepartment(Global.WelroDex._comodFiles.StaffAPI.Items(staffIndex), Global.WelroDex.Cloud.Session.modSession.Username, department, Global.WelroDex._comodFiles.GarviDex)
+        Return Global.RosterRules2.StaffRosterHelpers.IsStaffInDepartment(Global.WelroDex.Cloud.Session.modSession.Username, staffCode, department)
     End Function
 
     Friend Shared Function InvokeSaveRoster(ByVal target As Object) As Boolean

@@ -173,7 +173,7 @@ Partial Public Module _comodMain
                                                              1, FourWeekStartDate, SwitchBack, False), clSubmitted)
         ElseIf payUse.UseTwoWkOT Then
             If IsWeekly Then
-                TwoWeekOTWeekStart = CDate(Format(payUse.TwoWkOTStart, _comodKeyDefinitions.DateFormat))
+                TwoWeekOTWeekStart = CDate(Strings.Format(payUse.TwoWkOTStart, _comodKeyDefinitions.DateFormat))
                 ' If the cycle begins after the week start, nothing is fetched and TwoWeekTS stays
                 ' unset.
                 If TwoWeekOTWeekStart <= WeekStartDate Then
@@ -194,7 +194,7 @@ Partial Public Module _comodMain
         End If
 
         If payUse.UseFourWkOT Then
-            FourWeekOTWeekStart = CDate(Format(payUse.FourWkOTStart, _comodKeyDefinitions.DateFormat))
+            FourWeekOTWeekStart = CDate(Strings.Format(payUse.FourWkOTStart, _comodKeyDefinitions.DateFormat))
             ' As with the two-week cycle, but in 28-day steps. A cycle that starts after the week
             ' start leaves FourWeekTS unset.
             If FourWeekOTWeekStart <= WeekStartDate Then
@@ -217,7 +217,7 @@ Partial Public Module _comodMain
         End If
 
         If payUse.UseEightWkOT Then
-            EightWeekOTWeekStart = CDate(Format(payUse.EightWkOTStart, _comodKeyDefinitions.DateFormat))
+            EightWeekOTWeekStart = CDate(Strings.Format(payUse.EightWkOTStart, _comodKeyDefinitions.DateFormat))
             If EightWeekOTWeekStart <= WeekStartDate Then
                 Do While EightWeekOTWeekStart <= WeekStartDate
                     EightWeekOTWeekStart = EightWeekOTWeekStart.AddDays(56)

@@ -63,7 +63,7 @@ Partial Public Module _comodMain
         Else
             ' Copies through a JSON round trip instead of APIClone. Either way the caller's
             ' timesheet is kept out of the saved image.
-            Dim DuplicateOfWincash As Timesheet = JSONDeserialise(Of Timesheet)(SiteTimesheet.JSON)
+            Dim DuplicateOfWincash As Timesheet = JSONDeserialise(Of Timesheet)(JSONSerialise(SiteTimesheet))
             Dim CloudStorage As AutoSaveImage = New AutoSaveImage(DuplicateOfWincash, SiteTimesheetOrig)
             CloudStorage.StartDate = TimesheetStartDate
             If PromptforRestoreTimesheet Then
@@ -118,7 +118,7 @@ Partial Public Module _comodMain
 
     Public Function TimeStaffNotesEnabled(ConnectedToServer As Boolean, ByRef ButtonTextForMobileClockNotesOnDesktop As String) As Boolean
         If ConnectedToServer Then
-            Dim RemoteCompanyDetail As cls_WlCustomerSitesList = Cloud.Core.TryGetSportalCompanySettings(Cloud.Session.Username)
+            Dim RemoteCompanyDetail As cls_WlCustomerSitesList = modSportal.GetSportalSiteRec(Cloud.Session.Username)
             ' Server settings could not be fetched, so the last cached values are used.
             If RemoteCompanyDetail Is Nothing Then
                 ReadSportalSettingsFromCache()

@@ -89,12 +89,12 @@ Partial Public Module _comodMain
         ''' not a number gives 0 rather than an error.
         ''' </summary>
         Public Sub New(ByVal Clocktimes_GPSX_ClockTimes_GPSY As String)
-            If Split(Clocktimes_GPSX_ClockTimes_GPSY, ",").Length <> 2 Then
+            If Strings.Split(Clocktimes_GPSX_ClockTimes_GPSY, ",").Length <> 2 Then
                 Throw New Exception("Incorrect type")
             End If
             Dim Lat, Lng As String
-            Lat = CType(Split(Clocktimes_GPSX_ClockTimes_GPSY, ",")(0), String).Trim
-            Lng = CType(Split(Clocktimes_GPSX_ClockTimes_GPSY, ",")(1), String).Trim
+            Lat = CType(Strings.Split(Clocktimes_GPSX_ClockTimes_GPSY, ",")(0), String).Trim
+            Lng = CType(Strings.Split(Clocktimes_GPSX_ClockTimes_GPSY, ",")(1), String).Trim
             Latitude = Val(Lat)
             Longitude = Val(Lng)
         End Sub

@@ -137,7 +137,7 @@ Partial Public Module _comodMain
         ' example, Wednesday (3) goes back 3 days, and a Sunday is unchanged.
         dtmClockdate = ClockDate.AddDays(-ClockDate.DayOfWeek)
         ' The time of day does not affect the name; only the date and DateFormatName do.
-        strReturn = Format$(dtmClockdate, Setup.Dates.DateFormatName)
+        strReturn = Format$(dtmClockdate, clClockTimes.CLOCKFILE_DATE_FORMAT)
         If IncludeExtension Then strReturn = strReturn & ".csv"
 
         Return strReturn

@@ -360,5 +360,126 @@ Partial Public Module _comodMain
     Friend Function IsLoggedInAsSystemEngineer(ByVal access As Object) As Boolean
         Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
+
+    ''' <summary>The roster pages of one week (PrintRosterByDay).</summary>
+    Private Sub PrintRoster(ByVal a As Form, ByVal strCaption As String, ByVal _Submitted As clSubmitted, ByVal PayUse As clGroups.clPayGroup, ByVal dtStartDay As Date, ByVal ThisRoster As clRoster, ByVal ShowRequirement As Boolean,
+                            ByVal BreakPrinting As modEnums.enmBreakPrinting, ByVal ShowShiftHours As Boolean, ByVal ExcludeFinalise As Boolean, ByVal SortOrder As modEnums.enmRosterSortOptions, ByVal booVerticalGroups As Boolean,
+                            ByVal FromNextDayInAdvance As Boolean, ByVal ShowDailyTotalLine As Boolean, ByVal gStaff As clStaff, ByVal SelectedDepartments As List(Of String), ByRef Controls As clPrintData, ByVal co As ObsaTo.Core.CustomisedAward)
+        PrintRosterByDay(a, strCaption, _Submitted, PayUse, dtStartDay, ThisRoster, ShowRequirement, BreakPrinting, ShowShiftHours, ExcludeFinalise, SortOrder, booVerticalGroups, FromNextDayInAdvance, ShowDailyTotalLine, gStaff, SelectedDepartments, Controls, co)
+    End Sub
+
+    ''' <summary>The staff member's first department on the site.</summary>
+    Private Function ProcessStringPair(ByVal siteName As String, ByVal staffCode As String) As Object
+        Return RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(siteName, staffCode)
+    End Function
+
+    <System.Runtime.CompilerServices.Extension()>
+    Private Function GetStaffHomeDepartment(ByVal siteName As String, ByVal staffCode As String) As String
+        Return RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(siteName, staffCode)
+    End Function
+
+    Private Function SubtractMinutes(ByVal time As clTime, ByVal minutes As Integer) As Object
+        Return time - minutes
+    End Function
+
+    ''' <summary>Whether the staff member is on file and not terminated.</summary>
+    Private Function ActiveStatus(ByVal staff As clStaff, ByVal staffCode As String, ByVal includeTerminated As Boolean) As Boolean
+        Dim staffIndex As Integer = staff.IndexOf(staffCode, includeTerminated)
+        Return staffIndex <> -1 AndAlso Not staff(staffIndex).IsTerminated
+    End Function
+
+    Private Function IndexOfDepartment(ByVal departments As clGarviDexSettings.clDepartments, ByVal name As String) As Integer
+        Return departments.IndexOf(name)
+    End Function
+
+    Private Function SortPHPart(ByVal first As ObsaTo.Core.Timesheet.PHPart, ByVal second As ObsaTo.Core.Timesheet.PHPart) As Integer
+        Return Date.Compare(first.StartDate, second.StartDate)
+    End Function
+
+    ''' <summary>The date form of the payroll output files' names (sortable, and safe in a path).</summary>
+    Private Const strDateFormatv2_0 As String = "yyyy-MM-dd"
+
+    ''' <summary>
+    ''' Reads the location options of a single site from its own cloud record instead of the
+    ''' shared list. Off: the shared options are read.
+    ''' </summary>
+    Private ForcePrivateCloudForSingleSites As Boolean = False
+
+    ''' <summary>
+    ''' True keeps every timesheet change as an undo/redo snapshot; False keeps one autosave copy.
+    ''' </summary>
+    Public PromptforRestoreTimesheet As Boolean = False
+
+    ' The timesheet snapshot and autosave files under the user's roster folder.
+    Private Const FileSnapshot As String = "timesheet.roster"
+    Private Const FileAutoSave As String = "autosave.roster"
+
+    ''' <summary>
+    ''' Writes an object as JSON to a file (the older form of the call): Compress packs the text;
+    ''' ZipEncrypted is not supported by the storage layer and is ignored. Errors are shown on
+    ''' Form unless it is Nothing.
+    ''' </summary>
+    Public Function WriteAPIObject(ByVal WriteToDisk As Boolean, ByVal Form As Form, ByVal directoryPath As String, ByVal filename As String, ByVal component As Object, ByVal Compress As Boolean, ByVal ZipEncrypted As Boolean) As Boolean
+        Return WriteAPIObject(False, Form, directoryPath, filename, component, False, Form Is Nothing, "", Not Compress)
+    End Function
+
+    ''' <summary>
+    ''' Reads an object written by WriteAPIObject back into component (the older form of the call).
+    ''' When nothing can be read, component keeps its value; a message shows only with
+    ''' DisplayMsgIfNoLoad.
+    ''' </summary>
+    Public Sub ReadAPIObject(Of objType)(ByVal ReadFromDisk As Boolean, ByVal Form As Form, ByVal directoryPath As String, ByVal filename As String, ByRef component As objType, ByVal NotThreadSafe As Boolean, ByVal DisplayMsgIfNoLoad As Boolean)
+        Dim success As Boolean = False
+        Dim result As objType = ReadAPIObject(Of objType)(False, Form, directoryPath, filename, component, True, Not DisplayMsgIfNoLoad, success)
+        If success Then component = result
+    End Sub
+
+    Private Function GetError(ByVal e As Exception) As String
+        Return e.ToString()
+    End Function
+
+    Private Function GetGlobalPath(ByVal paths As clPaths, ByVal host As String, ByVal username As String) As String
+        Return paths.[Global](host, username)
+    End Function
+
+    Private Function GetOriginalPassword() As String
+        Return Cloud.Session.modSession.OrigPassword
+    End Function
+
+    Private Function ConvertClockTimesForPrinting(ByVal clockTimes As Object, ByVal weekStartDate As Date) As Object
+        Return ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(DirectCast(clockTimes, ObsaTo.Core.ClockTimes), weekStartDate)
+    End Function
+
+    Private Function IndexOf(ByVal staff As clStaff, ByVal staffCode As String, ByVal includeTerminated As Boolean) As Integer
+        Return staff.IndexOf(staffCode, includeTerminated)
+    End Function
+
+    Private Function SortTime(ByVal first As clClockTimes.clClock, ByVal second As clClockTimes.clClock) As Integer
+        Return first.Time.MinutesSinceMidnight.CompareTo(second.Time.MinutesSinceMidnight)
+    End Function
+
+    Private Function SortTime(ByVal first As ObsaTo.Core.ClockTimes.ClockTime, ByVal second As ObsaTo.Core.ClockTimes.ClockTime) As Integer
+        Return Date.Compare(first.Time, second.Time)
+    End Function
+
+    Private Function SortStartTime(ByVal first As SolriNia.Core.Split, ByVal second As SolriNia.Core.Split) As Integer
+        Return Date.Compare(first.StartTime, second.StartTime)
+    End Function
+
+    Private Sub ClearSplits(ByVal splits As Object)
+        DirectCast(splits, System.Collections.IList).Clear()
+    End Sub
+
+    Private Function GetRosterSplitCount(ByVal splits As Object) As Integer
+        Return DirectCast(splits, System.Collections.ICollection).Count
+    End Function
+
+    Private Sub AddSplit(ByVal splits As clRoster.clSplits, ByVal split As clRoster.clSplit)
+        splits.Add(split)
+    End Sub
+
+    Private Sub SortSplits3(ByVal splits As clRoster.clSplits)
+        splits.SortSplits()
+    End Sub
 End Module
 End Namespace

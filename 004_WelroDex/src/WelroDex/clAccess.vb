@@ -66,6 +66,13 @@ Public Class clAccess
             mMainSiteAPIPermissions = New APIPermission
             mAPIPermissions = New List(Of APIPermission)
         End Sub
+
+        ''' <summary>A user with the given login name and password and no permissions yet.</summary>
+        Public Sub New(ByVal Username As String, ByVal Password As String)
+            Me.New()
+            Me.Username = Username
+            Me.Password = Password
+        End Sub
         <Serializable()> _
         Public Class APIPermission
             Public SiteName As String

@@ -37,6 +37,13 @@ Partial Public Class clSubmitted
     Public CustomisedAward As ObsaTo.Core.CustomisedAward
     Public Event ProgressChanged As ProgressChangedEventHandler
 
+    ''' <summary>The notes of one day for one department ("" for the whole day).</summary>
+    Public ReadOnly Property Item(ByVal DayIndex As Integer, ByVal Department As String) As String
+        Get
+            Return DepartmentNotes(DayIndex, Department)
+        End Get
+    End Property
+
     Default Public Property DepartmentNotes(ByVal DayIndex As Integer, ByVal Department As String) As String
         Get
             If rawDeptNotes Is Nothing Then

@@ -10,7 +10,7 @@ Namespace WelroDex
             ''' sorts the rows and sets up grouping and totals for the grid.
             ''' </summary>
             Public Overrides Function GetData() As DataTable
-                Dim strUser As String = Cloud.Session.modSession.Username()
+                Dim strUser As String = Cloud.Session.modSession.Username
                 ' The copies taken here are written back to _comodFiles at the end, so the shared
                 ' settings and access are the same after the report as before it.
                 Dim _GarviDex As clGarviDexSettings = _comodMain.Clone(_comodFiles.GarviDex)

@@ -187,16 +187,23 @@ Partial Public Class frmEndOfDay_API
     ''' <summary>
     ''' Builds every control of row i: the shift strip, the clock strip above it, the name label,
     ''' the hours label and the cost label. The five row arrays must already hold more than i
-    ''' slots. Rows are RowHeight + 22 + HeaderHeight pixels apart, as CalculateSalesPeriod counts
-    ''' them, and the clock strip takes the RowHeight pixels above the shift strip. Strip names end
-    ''' in "_i", which the strip handlers split to find the row.
+    ''' slots. The layout is the faster end-of-day form's: during capture rows are 22 +
+    ''' HeaderHeight + RowHeight pixels apart, otherwise 36 + RowHeight, and the clock strip takes
+    ''' the RowHeight pixels above the shift strip. Strip names end in "_i", which the strip
+    ''' handlers split to find the row.
     ''' </summary>
     Private Sub BuildRow(ByVal i As Integer, ByVal dayDate As Date)
 
         ' Odd rows get the alternate shading.
         Dim isAltRow As Boolean = (i Mod 2 = 1)
         Dim businessHours As clGarviDexSettings.clBusHours = _comodFiles.GarviDex.BusinessHours
-        Dim rowTop As Integer = TopMargin + i * (RowHeight + 22 + HeaderHeight) + RowHeight
+        Dim rowTop As Integer
+        If AppSettings.ControlHelpers.CaptureInProgress Then
+            ' TopMargin already holds the first clock strip, so rows start right at it.
+            rowTop = TopMargin + i * (22 + HeaderHeight + RowHeight)
+        Else
+            rowTop = TopMargin + i * (36 + RowHeight) + RowHeight - 1
+        End If
 
         _rosterStrips(i) = New RosterStripAPIv2_0(isAltRow, GetType(ObsaTo.Core.Timesheet.Shift), dayDate, businessHours.Span, 6, businessHours.BlockLength, _comodFiles.LocOpts.MinShiftMinutes, 0,
                                                   AllRoleNamesAPIv2_0(False, _payGroup, True, _currentDayIndex, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _currentDayIndex, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _currentDayIndex, False),

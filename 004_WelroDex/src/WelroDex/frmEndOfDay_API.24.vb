@@ -25,6 +25,21 @@ Partial Public Class frmEndOfDay_API
         Public Owner As frmEndOfDay_API
 
         ''' <summary>
+        ''' Starts from the lookups of an earlier pass, or empty when previous is Nothing.
+        ''' </summary>
+        Public Sub New(ByVal previous As RosterBuildContext)
+            If previous Is Nothing Then Exit Sub
+            Me.ShiftsByKey = previous.ShiftsByKey
+            Me.StaffItemsByKey = previous.StaffItemsByKey
+            Me.NameFormat = previous.NameFormat
+            Me.IncludeRosterCode = previous.IncludeRosterCode
+            Me.IncludeDepartment = previous.IncludeDepartment
+            Me.IncludeRole = previous.IncludeRole
+            Me.StaffCodes = previous.StaffCodes
+            Me.Owner = previous.Owner
+        End Sub
+
+        ''' <summary>
         ''' Returns negative, zero or positive. Both keys must exist in ShiftsByKey, because the
         ''' SortedList indexer throws KeyNotFoundException otherwise. A key missing from
         ''' StaffItemsByKey is allowed and falls back to text built from the key.
@@ -219,6 +234,26 @@ Partial Public Class frmEndOfDay_API
         HIDE_NO_PAY = 1
         SHOW_ALL_STAFF = 2
     End Enum
+
+    ''' <summary>
+    ''' The form's own texts: the caption of the hide-labels box and the title parts.
+    ''' </summary>
+    Private NotInheritable Class pLangStrings
+        Public Shared ReadOnly HideDepartment As String = StringTable.StringTable.GetMessageText(619726)
+        Public Shared ReadOnly HideRole As String = StringTable.StringTable.GetMessageText(620324)
+        Public Shared ReadOnly ProcessShifts As String = StringTable.StringTable.GetMessageText(620364)
+        Public Const Comma_ As String = ", "
+    End Class
+
+    ''' <summary>
+    ''' The date in the title, as the faster end-of-day form shows it.
+    ''' </summary>
+    Private Shared ReadOnly ALMOST_LONG_DATE_FORMAT As String = StringTable.StringTable.GetMessageText(219136)
+
+    ''' <summary>
+    ''' The printed date range, with no leading zero on the day, e.g. 3/07/2024.
+    ''' </summary>
+    Private Const cDateFormatSingleDigitDay As String = "d/MM/yyyy"
 
 End Class
 End Namespace

@@ -36,7 +36,7 @@ Inherits System.Windows.Forms.Form
             ' at all.
             lbNoShiftTimes = True
             For liShiftIndex As Integer = 0 To mTimesheetAPIv2_0.Days(ltDate).Shifts.Count - 1
-                If GetShiftTotalMinutes(mTimesheetAPIv2_0.Days(ltDate).Shifts(liShiftIndex)) <> 0 Then
+                If TimesheetUtilsv2_0._Shift.modAPIShift.TotalMinutesInclRoles(mTimesheetAPIv2_0.Days(ltDate).Shifts(liShiftIndex)) <> 0 Then
                     lbNoShiftTimes = False
                     Exit For
                 End If
@@ -190,7 +190,7 @@ Inherits System.Windows.Forms.Form
 
         ' The auto-save copy is cleared only after a successful confirm or hand-back. The early
         ' False returns leave it in place.
-        ClearAutoSaveTimesheet()
+        _comodMain.DeleteAutoSaveTimesheet()
         Return True
 
     End Function

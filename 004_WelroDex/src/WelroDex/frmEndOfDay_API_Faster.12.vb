@@ -95,7 +95,7 @@ Partial Public Class frmEndOfDay_API_Faster
         Next
 
         ' The day is locked whenever the button caption differs from this text.
-        SetDayLocked(btnLockDay.Text <> StringTable.StringTable.GetMessageText(619590))
+        DayIsLocked = (btnLockDay.Text <> StringTable.StringTable.GetMessageText(619590))
 
         'Update The Notes
         If InStr(txtNotes.Text, vbCr) > 0 Then
@@ -142,7 +142,7 @@ Partial Public Class frmEndOfDay_API_Faster
                         If k <> ii Then
                             If msDepartmentFilter.Contains(DayShift.Splits.Item(k).Department) Then
                                 ' Any non-zero overlap counts as a clash.
-                                If GetSplitOverlap(DayShift.Splits.Item(ii), DayShift.Splits.Item(k)) <> 0 Then
+                                If TimesheetUtilsv2_0._Split.modAPISplit.OverlapMinutes(DayShift.Splits.Item(ii), DayShift.Splits.Item(k)) <> 0 Then
                                     liStaffIndex = FindStaffIndex(App.RosterHelpers.CurrentStaff, DayShift.StaffCode, False)
                                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, App.RosterHelpers.CurrentStaff(liStaffIndex).FullName(False, True, False, False) & " on " & DayShift.Splits.Item(k).Department & " from " & _comodMain.ShortTime(DayShift.Splits.Item(ii).StartTime, False) & " to " & _comodMain.ShortTime(DayShift.Splits.Item(ii).EndTime, False) & ".", MsgBoxStyle.OkOnly, Nothing)
                                     StartupHelpers.StartupTasks.RunStartupTask()

@@ -36,7 +36,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' The previous timesheet is loaded only for the first day of the period, and only when
         ' business hours cross midnight, because only then can a shift carry over from the day
         ' before the period.
-        If IsBusinessHoursIncludingMidnight(_comodFiles.GarviDex) AndAlso miDayIndexBase14 = 0 Then
+        If _comodMain.BusinessHoursIncludeMidnight(_comodFiles.GarviDex) AndAlso miDayIndexBase14 = 0 Then
             tPrevTimesheet = Global.App.RosterHelpers.GetTimesheetForDate(Me, BaseDate, pblnForPay)
         End If
 
@@ -46,7 +46,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
             ' Staff with no pay group have no minimum engagement rule, so their shifts are not
             ' checked.
-            ThisOne = CType(GetPayGroupForStaff(Global.App.RosterHelpers.CurrentStaff, sStaffCode, _payGroup), ObsaTo.Core.Group)
+            ThisOne = _comodMain.GetPayGroup(Global.App.RosterHelpers.CurrentStaff, sStaffCode, _payGroup)
 
             If ThisOne Is Nothing Then Continue For
 

@@ -189,7 +189,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' The stored option is the inverse of the checkbox.
         _comodFiles.LocOpts.Time.HideCosts = Not chkCostPerShift.Checked
 
-        WriteLocalOptions(Me)
+        _comodSerialise.WriteLocOpts(Me)
 
     End Sub
 

@@ -81,7 +81,7 @@ Partial Public Class frmEndOfDay_API_Faster
         End If
         'Hours Label
         lblDailyHours.Text = Format((_Day.modAPIDay.MinutesPaidForDepartments(mTimesheetAPIv2_0.Days(this), msDepartmentFilter) / 60), "0.00#")
-        CalcWageSalesPercent()
+        CalcWageSalesPcnt()
     End Sub
 
     Private Sub HandleMouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -141,7 +141,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' and written back.
         _comodSerialise.ReadLocOpts(Me, "", "")
         _comodFiles.LocOpts.Time.FlipClockTimes = chkFlipTimes.Checked
-        WriteLocalOptions()
+        _comodSerialise.WriteLocOpts(Me)
         Me.Refresh()
 
 

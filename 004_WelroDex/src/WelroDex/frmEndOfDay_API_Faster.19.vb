@@ -23,7 +23,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
         Dim BusinessHours As clGarviDexSettings.clBusHours = GarviDex.BusinessHours
 
-        _rosterStrips(i) = New RosterStripAPIv2_0(blnAlt, GetType(ObsaTo.Core.Timesheet.Shift), DefaultDate, BusinessHours.Span, 6, BusinessHours.BlockLength, LocOpts.MinShiftMinutes, 0, AllRoleNamesAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), GetAllDeptNames(), GetAllDeptTextColours(), GetAllDeptFillColours(), Messages.AllShiftTypes, 60, Color.FromArgb(Colours.Standard.StandardShiftTextColour), Color.FromArgb(Colours.Standard.StandardShiftFillColour), Color.FromArgb(Colours.Standard.ErrorShiftTextColour), Color.FromArgb(Colours.Standard.ErrorShiftFillColour), False, False, False, False, AddressOf GetLastInsertIntoShiftMinutes, AddressOf SaveLastInsertIntoShiftMinutes, False, "", GarviDex.EndOfDayByDepartment, False, True)
+        _rosterStrips(i) = New RosterStripAPIv2_0(blnAlt, GetType(ObsaTo.Core.Timesheet.Shift), DefaultDate, BusinessHours.Span, 6, BusinessHours.BlockLength, LocOpts.MinShiftMinutes, 0, AllRoleNamesAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), modRolesDepts.AllDeptNames(), modRolesDepts.AllDeptTextColours(), modRolesDepts.AllDeptFillColours(), Messages.AllShiftTypes, 60, Color.FromArgb(Colours.Standard.StandardShiftTextColour), Color.FromArgb(Colours.Standard.StandardShiftFillColour), Color.FromArgb(Colours.Standard.ErrorShiftTextColour), Color.FromArgb(Colours.Standard.ErrorShiftFillColour), False, False, False, False, AddressOf GetLastInsertIntoShiftMinutes, AddressOf SaveLastInsertIntoShiftMinutes, False, "", GarviDex.EndOfDayByDepartment, False, True)
         ' The clock strip gets no department lists or shift-ref callbacks. It uses this form's
         ' shift colours for both normal and error shifts.
         ClockStrips(i) = New RosterStripAPIv2_0(blnAlt, GetType(ObsaTo.Core.ClockTimes.ClockTime), DefaultDate, BusinessHours.Span, 6, BusinessHours.BlockLength, LocOpts.MinShiftMinutes, 0, AllRoleNamesAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleTextColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), AllRoleFillColoursAPIv2_0(False, _payGroup, True, _dayOffset, False), Nothing, Nothing, Nothing, Messages.AllShiftTypes, 60, ShiftTextColour, ShiftFillColour, ShiftTextColour, ShiftFillColour, False, False, False, False, Nothing, Nothing, False, "", False, False, True)
@@ -74,7 +74,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
         AddHandler _rosterStrips(i).SelectionChanged, AddressOf UpdateHoursForDay
         AddHandler _rosterStrips(i).ActionClicked, AddressOf UpdatePaidShifts
-        AddHandler _rosterStrips(i).GetNewShiftRef, AddressOf EditShiftEntry
+        AddHandler _rosterStrips(i).GetNewShiftRef, AddressOf LoadShiftFromStrip
         AddHandler _rosterStrips(i).ManualEntry, AddressOf EditStaffShift
 
         If AppSettings.ControlHelpers.CaptureInProgress Then

@@ -14,7 +14,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' back.
         _comodSerialise.ReadLocOpts(Me, "", "")
         _comodFiles.LocOpts.Time.HideRoleDept = Me.chkHideRoleDept.Checked
-        WriteLocalOptions(Me)                                'save local options    
+        _comodSerialise.WriteLocOpts(Me)                                'save local options    
         Me.Refresh()
     End Sub
 
@@ -50,7 +50,7 @@ Partial Public Class frmEndOfDay_API_Faster
         AddHeaderLabel(StringTable.StringTable.GetMessageText(236392), ContentAlignment.MiddleCenter, 120 + ColumnWidth + 15, 40, False)
         _isInitialised = True
 
-        If IsLeaveBookingEnabled() Then
+        If _comodMain.gLeaveBookingEnabled() Then
             If bLoadLeave Then
                 _comodMain.LoadLeaveDates(App.RosterHelpers.CurrentStaff, Me, RosterDate.Year.ToString(), False, True)
                 populateLeave()
@@ -96,9 +96,9 @@ Partial Public Class frmEndOfDay_API_Faster
                                 ' SkipValidation switches the check to the alternate clock times
                                 ' for the same day offset.
                                 If SkipValidation Then
-                                    bClockedIn = IsDayClockedIn(ClockTimesAlternate.Days(_dayOffset), _comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(iStaff).Code)
+                                    bClockedIn = ClockTimesAlternate.Days(_dayOffset).IsClockedIn(_comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(iStaff).Code)
                                 Else
-                                    bClockedIn = IsDayClockedIn(_clockTimes.Days(_dayOffset), _comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(iStaff).Code)
+                                    bClockedIn = _clockTimes.Days(_dayOffset).IsClockedIn(_comodFiles.GarviDex, App.RosterHelpers.CurrentStaff(iStaff).Code)
                                 End If
                                 If bClockedIn Then
                                     ' Cancel closes the form and returns before labels and notes
@@ -129,7 +129,7 @@ Partial Public Class frmEndOfDay_API_Faster
         txtNotes.Text = Replace(mTimesheetAPIv2_0.Days(dteDay).DepartmentInfo(sDepartment).Notes, StringTable.StringTable.GetMessageText(12150), StringTable.StringTable.GetMessageText(4824))
         SetNotesReadonly(False)
 
-        If ShowDepartmentNotes() Then
+        If GetUseAltNotes() Then
             ' With several departments, their notes are joined with a separator and shown
             ' read-only; departments with empty notes are left out, e.g. only A and C with notes
             ' gives "A…notesA", a separator, then "C…notesC".

@@ -39,7 +39,7 @@ Partial Class frmEndOfDay_API_Faster
             ' Department-split sales are loaded elsewhere and return early, skipping the grid
             ' refresh below.
             If _comodFiles.GarviDex.SeparateSalesByDepartment OrElse _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
-                If GetSalesFlag(App.RosterHelpers.CurrentSales, _comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType) Then
+                If App.RosterHelpers.CurrentSales.SupportsSalesByDeptartment(_comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType) Then
                     LoadSalesbyDepartment()
                     Return
                 End If
@@ -152,9 +152,9 @@ Partial Class frmEndOfDay_API_Faster
         ' On a fortnightly timesheet, day indexes above 6 belong to the second week, which uses
         ' the alternate clock-time set.
         If IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate) AndAlso miDayIndexBase14 > 6 Then
-            EditClockTime(lsSelectedDate, lnClockIndex, iro, ClockTimesAlternate)
+            ClockTimeToSplit(lsSelectedDate, lnClockIndex, iro, ClockTimesAlternate)
         Else
-            EditClockTime(lsSelectedDate, lnClockIndex, iro, _clockTimes)
+            ClockTimeToSplit(lsSelectedDate, lnClockIndex, iro, _clockTimes)
         End If
     End Sub
 

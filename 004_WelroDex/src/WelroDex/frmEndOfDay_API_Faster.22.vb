@@ -243,7 +243,7 @@ Partial Public Class frmEndOfDay_API_Faster
         End Select
         _comodSerialise.ReadLocOpts(Me, "", "")
         _comodFiles.LocOpts.Time.TimeSortingOption = _sortOrder
-        WriteLocalOptions(Me)
+        _comodSerialise.WriteLocOpts(Me)
 
         ' The handler is detached so that resetting the box to index 0 does not run this method
         ' again. Index 0 keeps the stored order.

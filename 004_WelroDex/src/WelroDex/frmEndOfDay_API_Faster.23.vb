@@ -110,7 +110,7 @@ Partial Public Class frmEndOfDay_API_Faster
     Private Sub HandleGridCellChanged(sender As Object, e As DataGridViewCellEventArgs)
         mbChanged = True
 
-        CalcWageSalesPercent(Me)
+        CalcWageSalesPcnt()
     End Sub
 
     Private Sub HandleComboSelectionChanged(sender As Object, e As EventArgs)
@@ -213,7 +213,7 @@ Partial Public Class frmEndOfDay_API_Faster
         Me.Close()
 
         ' This runs after Close has been requested, because Close does not end this method.
-        CompleteDayChange()
+        StartupHelpers.StartupTasks.RunStartupTask()
 
     End Sub
 

@@ -8,9 +8,9 @@ Partial Public Class frmEndOfDay_API_Faster
         Dim liOldCount As Integer = SHIFT_SELECTOR_COUNT
         Dim liLines As Integer
         If Global.AppSettings.ControlHelpers.CaptureInProgress Then
-            liLines = CalcLineCount(GetControlHeight(GetShiftParentControl(Me)), False)
+            liLines = CalculateShiftSelectorCount(GetControlHeight(GetShiftControlParent()), False)
         Else
-            liLines = CalcLineCount(GetControlHeight2(Me), True) - 2
+            liLines = CalculateShiftSelectorCount(GetControlHeight2(Me), True) - 2
         End If
 
         Dim liNewCount As Integer = liLines
@@ -31,11 +31,11 @@ Partial Public Class frmEndOfDay_API_Faster
             ' Preserve cuts the arrays. Removing them afterwards would lose the references and
             ' leave orphan controls on the parent.
             For Index As Integer = liOldCount - 1 To liNewCount Step -1
-                CType(GetShiftParentControl(Me), Control).Controls.Remove(ClockLabels(Index))
-                CType(GetShiftParentControl(Me), Control).Controls.Remove(_rosterStrips(Index))
+                GetShiftControlParent().Controls.Remove(ClockLabels(Index))
+                GetShiftControlParent().Controls.Remove(_rosterStrips(Index))
                 GetShiftControlParent().Controls.Remove(ClockStrips(Index))
-                CType(GetShiftParentControl(Me), Control).Controls.Remove(HoursLabels(Index))
-                CType(GetShiftParentControl(Me), Control).Controls.Remove(ConfirmedLabels(Index))
+                GetShiftControlParent().Controls.Remove(HoursLabels(Index))
+                GetShiftControlParent().Controls.Remove(ConfirmedLabels(Index))
             Next
 
             ReDim Preserve _rosterStrips(SHIFT_SELECTOR_COUNT - 1)
@@ -43,7 +43,7 @@ Partial Public Class frmEndOfDay_API_Faster
             ReDim Preserve ClockLabels(SHIFT_SELECTOR_COUNT - 1)
             ReDim Preserve HoursLabels(SHIFT_SELECTOR_COUNT - 1)
             ReDim Preserve ConfirmedLabels(SHIFT_SELECTOR_COUNT - 1)
-            RefreshVisibleRows()
+            Slide()
         ElseIf liNewCount > liOldCount Then
             SHIFT_SELECTOR_COUNT = liNewCount
             LayoutScrollBar()
@@ -64,10 +64,10 @@ Partial Public Class frmEndOfDay_API_Faster
                 RefreshStaffRow(Index, False, lsStaff)
             Next
 
-            RefreshVisibleRows()
+            Slide()
         Else
             LayoutScrollBar()
-            RefreshVisibleRows()
+            Slide()
         End If
     End Sub
 
@@ -121,8 +121,8 @@ Partial Public Class frmEndOfDay_API_Faster
     End Function
 
     Public Sub UpdateBrandTheme()
-        AssignBackColor(GetShiftParentControl(Me), NewLook.Colours.modNewLookColours.REBRAND_BG)
-        AssignBackColor(GetTimeStripParent2(Me), NewLook.Colours.modNewLookColours.REBRAND_BG)
+        GetShiftControlParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
+        GetTimeStripParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
 
         ' The parent backgrounds are set even before any rows exist.
         If ClockLabels Is Nothing Then Exit Sub
@@ -164,6 +164,46 @@ Partial Public Class frmEndOfDay_API_Faster
 
     Public Overridable Sub SetNotesReadonly(ByVal ReadOnlyNote As Boolean)
         txtNotes.ReadOnly = ReadOnlyNote
+    End Sub
+
+    ''' <summary>
+    ''' How many shift rows fit in the given height. During capture rows are RowSpacing + 22 +
+    ''' SubRowOffset pixels apart below TopOffset, and a part row counts as a row unless toNext is
+    ''' set. Otherwise 151 pixels are kept for the headings and totals, toNext takes one row off,
+    ''' a negative result falls back to 9, and one more row is given up when the sales grid is
+    ''' shown.
+    ''' </summary>
+    Private Function CalculateShiftSelectorCount(ByVal height As Integer, Optional ByVal toNext As Boolean = False) As Integer
+        Dim rowPitch As Integer = RowSpacing + 22 + SubRowOffset
+        Dim lines As Integer
+        If AppSettings.ControlHelpers.CaptureInProgress Then
+            If toNext Then Return CInt(Math.Floor((height - TopOffset) / rowPitch))
+            If (height - TopOffset) Mod rowPitch > 0 Then Return CInt(Math.Floor((height - TopOffset) / rowPitch) + 1)
+            Return CInt((height - TopOffset) / rowPitch)
+        End If
+        lines = CInt((height - 151 - TopOffset) / rowPitch - If(toNext, 1, 0))
+        If lines < 0 Then lines = 9
+        If _comodFiles.SiteSettings.ShowSales Then Return lines - 1
+        If _comodFiles.GarviDex.UseCostCentres AndAlso _comodFiles.GarviDex.ForceSalesByCostCentre Then Return lines - 1
+        Return lines
+    End Function
+
+    ''' <summary>
+    ''' Adds a bold column heading to the headings panel. Anchored headings take one 22-pixel row
+    ''' and follow the right edge; the others span both rows at 44 pixels.
+    ''' </summary>
+    Private Sub AddHeaderLabel(ByVal sText As String, ByVal LabelAlignment As ContentAlignment, ByVal nLeft As Integer, ByVal nWidth As Integer, ByVal bAnchor As Boolean)
+        Dim lbl As New Label
+        lbl.Parent = pnlHeadings
+        lbl.Text = sText
+        lbl.TextAlign = LabelAlignment
+        lbl.Font = New Font(lbl.Font, FontStyle.Bold)
+        If bAnchor Then
+            lbl.SetBounds(nLeft, 0, nWidth, 22)
+        Else
+            lbl.SetBounds(nLeft, 0, nWidth, 44)
+        End If
+        lbl.Anchor = AnchorStyles.Right Or AnchorStyles.Top
     End Sub
 
 End Class

@@ -50,7 +50,7 @@ Partial Public Class frmEndOfDay_API_Faster
             Exit Sub
         End If
 
-        _payGroup = ConvertPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(mtTimesheetStartDate))
+        _payGroup = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(mtTimesheetStartDate))
 
         ClockTimesAPI = Nothing
         If Not ClockTimeUtilsv2_0.modAPIClockTimev2_0.Read(Me, WelroDex.Cloud.Session.modSession.Username, mtTimesheetStartDate, mtTimesheetEndDate, Nothing, ClockTimesAPI, False, False) Then
@@ -151,7 +151,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ElseIf Not IsReadOnly Then
             ' This uses the pay group in force at the current time rather than the one loaded for
             ' the timesheet start.
-            If Not PayGroupHasNoPubHols(_comodFiles.Groups.GetPayGroupAt(GetCurrentTime())) Then
+            If Not _comodFiles.Groups.GetPayGroupAt(GetCurrentTime()).NoPubHols() Then
                 Dim lstPubHolDates As New List(Of Date)
                 ' The loop bound is inclusive, so this covers 14 or 7 days.
                 Dim intLastDay As Integer = If(_comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), 13, 6)
@@ -277,7 +277,7 @@ Partial Public Class frmEndOfDay_API_Faster
         End If
         grpNotes.Visible = blnShowNotes
 
-        GetMainScrollBar(Me).Parent = GetShiftParentControl(Me)
+        GetMainScrollBar(Me).Parent = GetShiftControlParent()
         LayoutScrollBar()
 
         If Not Global.AppSettings.ControlHelpers.CaptureInProgress Then
@@ -468,7 +468,7 @@ Partial Public Class frmEndOfDay_API_Faster
             End If
         End If
 
-        CompleteShow()
+        UpdateProcessedState()
 
         ' When the caller passes False, refresh calls are still blocked on return, and the caller
         ' must unblock them.

@@ -385,7 +385,7 @@ Partial Public Class frmEndOfDay_API_Faster
     Private Sub SaveLastInsertIntoShiftMinutes(ByVal Minutes As Integer)
         _comodSerialise.ReadLocOpts(Me, "", "")
         _comodFiles.LocOpts.LastInsertIntoShiftMinutes = Minutes
-        WriteLocalOptions(Me)
+        _comodSerialise.WriteLocOpts(Me)
     End Sub
 
     ''' <summary>

@@ -48,7 +48,7 @@ Partial Public Class frmEndOfDay_API_Faster
         Dim nSplit As Integer
 
         dtDay = CDate(Format(BaseDate.AddDays(_dayOffset), StringTable.StringTable.GetMessageText(237358)))
-        GetDayIndexOf(dtDay)
+        _comodMain.GetDayIndex(dtDay)
         dtOpen = _comodFiles.GarviDex.BusinessHours.Span.StartTime.ToDate(dtDay, False)
         dtClose = _comodFiles.GarviDex.BusinessHours.Span.EndTime.ToDate(dtDay, False)
         nLastShift = mTimesheetAPIv2_0.Days.Item(mtTimesheetStartDate.AddDays(miDayIndexBase14)).Shifts.Count - 1
@@ -152,7 +152,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' -1 means the staff code is not in the current staff list, so the row refresh and balance
         ' check are skipped.
         If nRow <> -1 Then
-            RefreshStaffColumn(nColumn, shift.StaffCode, App.RosterHelpers.CurrentStaff(nRow), True)
+            DrawIndicators(nColumn, shift.StaffCode, App.RosterHelpers.CurrentStaff(nRow), True)
             CheckAcrBalancesForEmployee(App.RosterHelpers.CurrentStaff(nRow))
         End If
         UpdateDailyTotals()
@@ -183,10 +183,10 @@ Partial Public Class frmEndOfDay_API_Faster
         vscMain.Minimum = 0
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            iBusinessHours = CalcVisibleLines(Me.Height, True)
+            iBusinessHours = CalculateShiftSelectorCount(Me.Height, True)
         Else
             ' Outside a capture, two fewer lines count as visible.
-            iBusinessHours = CalcVisibleLines(Me.Height, True) - 2
+            iBusinessHours = CalculateShiftSelectorCount(Me.Height, True) - 2
         End If
 
         If VisibleLineCount > iBusinessHours Then

@@ -53,7 +53,7 @@ Partial Public Class frmEndOfDay_API_Faster
         ' three days earlier.
         Dim frmA As New frmTimePicker(CType(Me, Form), RosterDate.AddDays(-miDayIndexBase14), Global.App.RosterHelpers.CurrentStaff, miDayIndexBase14, staffcode, clrow)
         With frmA
-            BringControlForward(frmA)
+            frmA.BringToFront()
             ' Centred on this form, e.g. width 800 and picker 400 gives Left 200.
             .Left = CInt((Me.Width - .Width) / 2)
             .Top = CInt((Me.Height - .Height) / 2)
@@ -146,11 +146,11 @@ Partial Public Class frmEndOfDay_API_Faster
                 End If
             End If
 
-            If IsWithinMidnightEnd(tStart, bNextDay) Then
+            If _comodMain.WithinMidnightEnd(tStart, bNextDay) Then
                 tStart = tStart.AddDays(1)
             End If
 
-            If IsWithinMidnightEnd(tEnd, bNextDay) Then
+            If _comodMain.WithinMidnightEnd(tEnd, bNextDay) Then
                 tEnd = tEnd.AddDays(1)
             End If
 
@@ -249,9 +249,9 @@ Partial Public Class frmEndOfDay_API_Faster
                     ' outer pass can overwrite the text an earlier pass set on the same split.
                     For iOther = shift.Splits.Count - 1 To 0 Step -1
                         If TimesheetUtilsv2_0._Split.modAPISplit.OverlapMinutes(shift.Splits(iSplit), shift.Splits(iOther)) <> 0 Then
-                            SetRosterInvalid(strip, iOther, CStr(LookupById(622306)) & shift.Splits(iSplit).Department & CStr(LookupById(622348)))
+                            strip.Invalid(iOther) = (CStr(LookupById(622306)) & shift.Splits(iSplit).Department & CStr(LookupById(622348)))
                         Else
-                            SetRosterInvalid(strip, iOther, "")
+                            strip.Invalid(iOther) = ("")
                         End If
                     Next
                 End If

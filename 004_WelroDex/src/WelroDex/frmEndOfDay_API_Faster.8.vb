@@ -116,9 +116,9 @@ Partial Public Class frmEndOfDay_API_Faster
         ' alternate clock set. For example, index 9 edits ClockTimesAlternate, while index 3 edits
         ' _clockTimes.
         If IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate) AndAlso (miDayIndexBase14 > 6) Then 'Second week of a fortnightly timesheet
-            EditClockTime(lsStaffCode, lClockIndex, lStrip, ClockTimesAlternate)
+            ClockTimeToSplit(lsStaffCode, lClockIndex, lStrip, ClockTimesAlternate)
         Else
-            EditClockTime(lsStaffCode, lClockIndex, lStrip, _clockTimes)
+            ClockTimeToSplit(lsStaffCode, lClockIndex, lStrip, _clockTimes)
         End If
     End Sub
 
@@ -141,7 +141,7 @@ Partial Public Class frmEndOfDay_API_Faster
         For i = 0 To SHIFT_SELECTOR_COUNT - 1
             RefreshStaffRow(i, False, lDefCodeList)
         Next
-        FillFromTo()
+        Slide()
         Refresh()
     End Sub
 #Region "Note"
@@ -195,7 +195,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
             _Frm.Controls.Add(pTextBox)
             _Frm.Controls.Add(btnOK)
-            ApplyFormLayout(_Frm)
+            AppSettings.ControlHelpers.ReplaceTitleBar(_Frm)
         Else
             _Frm.Size = New Size(600, 320)
 

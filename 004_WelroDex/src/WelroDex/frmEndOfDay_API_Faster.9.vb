@@ -234,7 +234,7 @@ CheckReadOnly:
 
         ' This runs on every path, including hidden, filtered and past-the-end rows. Only the
         ' early exit for a missing strip skips the row state and daily totals.
-        UpdateStaffRowState(miLine, sStaffCode, le, bResetTimes)
+        DrawIndicators(miLine, sStaffCode, le, bResetTimes)
         UpdateDailyTotals()
     End Sub
 

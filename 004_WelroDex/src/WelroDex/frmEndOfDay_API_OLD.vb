@@ -278,9 +278,9 @@ Partial Public Class frmEndOfDay_API
 
         ' Hours come from the working timesheet, not the costing copy; for example 450 paid
         ' minutes show as 7.5.
-        Me.lblDailyHours.Text = Format(TimesheetUtilsv2_0._Day.modAPIDay.MinutesPaidForDepartments(mTimesheetAPIv2_0.Days(dt), Me.msDepartmentFilter) / 60, _comodFiles.Colours.sHrs)
+        Me.lblDailyHours.Text = Format(TimesheetUtilsv2_0._Day.modAPIDay.MinutesPaidForDepartments(mTimesheetAPIv2_0.Days(dt), Me.msDepartmentFilter) / 60, tFormats.Hours)
 
-        RunWageSalesCalculation()
+        CalcWageSalesPcnt()
     End Sub
 
     Private Sub SyncLocalOptions2(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
@@ -288,7 +288,7 @@ Partial Public Class frmEndOfDay_API
         ' The stored options are read first so that writing them back changes only the flip
         ' setting.
         _comodSerialise.ReadLocOpts(Me, "", "")
-        _comodFiles.LocOpts.Time.FlipClockTimes = Me.chkFlipClockTimes.Checked
+        _comodFiles.LocOpts.Time.FlipClockTimes = Me.chkFlipTimes.Checked
         _comodSerialise.WriteLocOpts(Me)
         Me.Refresh()
 
@@ -301,7 +301,7 @@ Partial Public Class frmEndOfDay_API
         Me.mbIgnoreScroll = True
 
         'REMEMBER WHERE THE CURRENT SHIFT IS IN THE VSCROLLER IN RELATION TO THE TOP OF THE LIST
-        iTopVisibleLine = CInt(Me.vScroller.Value)
+        iTopVisibleLine = CInt(Me.vscMain.Value)
         ' Integer division turns one standard notch of 120 into one line, and wheeling up moves
         ' toward the top; a delta under 100 gives no movement.
         iTopVisibleLine = iTopVisibleLine - e.Delta \ 100
@@ -313,12 +313,12 @@ Partial Public Class frmEndOfDay_API
 
         ' For example, with a maximum of 50 and 20 selectors, any line of 33 or more is refused;
         ' an out-of-range move is ignored rather than clamped.
-        If iTopVisibleLine >= CInt(Me.vScroller.Maximum) - Me.SHIFT_SELECTOR_COUNT + 3 Then
+        If iTopVisibleLine >= CInt(Me.vscMain.Maximum) - Me.SHIFT_SELECTOR_COUNT + 3 Then
             Me.mbIgnoreScroll = False
             Exit Sub
         End If
 
-        Me.vScroller.Value = iTopVisibleLine
+        Me.vscMain.Value = iTopVisibleLine
         'REMEMBER THE VALUE OF THE VERTICAL SCROLLER
         Me.miTopVisibleLine = iTopVisibleLine
 
@@ -327,5 +327,14 @@ Partial Public Class frmEndOfDay_API
         Me.mbIgnoreScroll = False
 
     End Sub
+
+    ''' <summary>
+    ''' The formats of the daily totals, as the faster end-of-day form shows them: the cost with
+    ''' thousands separators and no currency sign, the hours to two or three decimals.
+    ''' </summary>
+    Private NotInheritable Class tFormats
+        Public Const CurrencyNoDollar As String = "#,##0.00"
+        Public Const Hours As String = "0.00#"
+    End Class
 End Class
 End Namespace

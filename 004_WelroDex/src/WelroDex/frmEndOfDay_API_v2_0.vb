@@ -99,21 +99,21 @@ Partial Public Class frmEndOfDay_API
         Next iAgencyStaffIndex
 
         ' The lock state is taken from the lock button's caption.
-        SetDayLocked(cmdLockDay.Text <> StringTable.StringTable.GetMessageText(619590))
+        SetDayLocked(btnLockDay.Text <> StringTable.StringTable.GetMessageText(619590))
 
         ' Each loop repeats until the searched text is gone, so text produced by one pass is
         ' cleared by the next.
-        While InStr(txtEndOfDayNotes.Text, CStr(GetObjectByIndex(30732)), CompareMethod.Binary) > 0
-            txtEndOfDayNotes.Text = txtEndOfDayNotes.Text.Replace(CStr(GetObjectByIndex(4824)), StringTable.StringTable.GetMessageText(12150)).Replace(CStr(GetObjectByIndex(30732)), CStr(GetObjectByIndex(12150)))
+        While InStr(txtNotes.Text, CStr(GetObjectByIndex(30732)), CompareMethod.Binary) > 0
+            txtNotes.Text = txtNotes.Text.Replace(CStr(GetObjectByIndex(4824)), StringTable.StringTable.GetMessageText(12150)).Replace(CStr(GetObjectByIndex(30732)), CStr(GetObjectByIndex(12150)))
         End While
 
-        While InStr(txtEndOfDayNotes.Text, StringTable.StringTable.GetMessageText(25286), CompareMethod.Binary) > 0
-            txtEndOfDayNotes.Text = Replace(txtEndOfDayNotes.Text, CStr(GetObjectByIndex(25286)), CStr(GetObjectByIndex(4832)))
+        While InStr(txtNotes.Text, StringTable.StringTable.GetMessageText(25286), CompareMethod.Binary) > 0
+            txtNotes.Text = Strings.Replace(txtNotes.Text, CStr(GetObjectByIndex(25286)), CStr(GetObjectByIndex(4832)))
         End While
 
         ' Notes are stored only under sDept, which is the first filtered department.
-        If Not GetTextBoxFlag(txtEndOfDayNotes) Then
-            mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo(sDept).Notes = txtEndOfDayNotes.Text
+        If Not txtNotes.ReadOnly Then
+            mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo(sDept).Notes = txtNotes.Text
         End If
 
     End Sub

@@ -341,5 +341,144 @@ Partial Public Class frmImportStaff_API
 
     End Sub
 
+    ''' <summary>
+    ''' Step one for a file: fills the unconverted grid from the file. A delimited text file is
+    ''' split with the chosen delimiter; any other file is read as XML by TryLoadDataFile, which
+    ''' leaves its records in _currentFileName joined by its own separators. The first line gives
+    ''' the column headings, each shown with its column number, which the mapping step refers to.
+    ''' Returns False, with a message, when the file holds no data lines.
+    ''' </summary>
+    Private Function ParseImportFile() As Boolean
+        Dim lines() As String
+        Dim delimiter As String
+        Dim headings() As String
+        Dim fields() As String
+        Dim values() As Object
+        Dim lineIndex As Integer
+        Dim columnIndex As Integer
+
+        If Me.cboDataFormat.Text = CStr(GetResourceItem(348472)) Then
+            ' Delimited text, as read from the file in step one.
+            If Me.rdoTabDelimitation.Checked Then
+                delimiter = vbTab
+            ElseIf Me.rdoSemicolonDelimitation.Checked Then
+                delimiter = ";"
+            ElseIf Me.rdoSpaceDelimitation.Checked Then
+                delimiter = " "
+            ElseIf Me.rdoOtherDelimitation.Checked AndAlso Me.txtOtherDelimitation.Text <> "" Then
+                delimiter = Me.txtOtherDelimitation.Text
+            Else
+                delimiter = ","
+            End If
+            lines = _currentFileName.Split(New String() {vbCrLf, vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Else
+            If Not TryLoadDataFile() Then Return False
+            delimiter = CStr(GetResourceItem(12144))
+            lines = _currentFileName.Split(New String() {CStr(GetResourceItem(4824))}, StringSplitOptions.RemoveEmptyEntries)
+        End If
+
+        If lines.Length < 2 Then
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetResourceItem(27088)), MsgBoxStyle.OkOnly, Nothing)
+            Return False
+        End If
+
+        uctGridUnconvertedData.usrRows.Clear()
+        uctGridUnconvertedData.usrColumns.Clear()
+
+        headings = SplitImportLine(lines(0), delimiter)
+        For columnIndex = 0 To headings.Length - 1
+            uctGridUnconvertedData.usrColumns.Add(100, CStr(columnIndex + 1) & " " & headings(columnIndex), uctGrid.enumType.TEXT, True, Nothing)
+        Next
+
+        For lineIndex = 1 To lines.Length - 1
+            fields = SplitImportLine(lines(lineIndex), delimiter)
+            ' Every row gets one value per heading; short lines are padded, long ones cut.
+            values = New Object(headings.Length - 1) {}
+            For columnIndex = 0 To headings.Length - 1
+                values(columnIndex) = GetArrayItemOrEmpty(fields, columnIndex)
+            Next
+            uctGridUnconvertedData.usrRows.Add(Nothing, values)
+        Next
+
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Splits one line of the import file and takes the surrounding quotes off each field.
+    ''' </summary>
+    Private Shared Function SplitImportLine(ByVal line As String, ByVal delimiter As String) As String()
+        Dim fields() As String = line.Split(New String() {delimiter}, StringSplitOptions.None)
+        For index As Integer = 0 To fields.Length - 1
+            fields(index) = fields(index).Trim()
+            If fields(index).Length >= 2 AndAlso fields(index).StartsWith("""") AndAlso fields(index).EndsWith("""") Then
+                fields(index) = fields(index).Substring(1, fields(index).Length - 2)
+            End If
+        Next
+        Return fields
+    End Function
+
+    ''' <summary>
+    ''' Step two: rebuilds the converted grid from the unconverted one with the column numbers
+    ''' chosen in the mapping step (1 is the first column, 0 leaves a field empty). The card
+    ''' status column goes into column 6, which is shown only for file imports. Each row is matched
+    ''' to the roster by payroll code or by name, as chosen in step one; a match is listed as an
+    ''' update (last column True), anything else as new staff.
+    ''' </summary>
+    Private Sub RefreshConvertedData()
+        Dim rowIndex As Integer
+        Dim surname As String
+        Dim givenNames As String
+        Dim payrollCode As String
+        Dim rateText As String
+        Dim rate As Single
+        Dim staffIndex As Integer
+        Dim newStaff As clStaff.Entry
+
+        UctGridConvertedData.usrRows.Clear()
+
+        For rowIndex = 0 To uctGridUnconvertedData.usrRows.Count - 1
+            surname = MappedCellText(nudSurnameMappings, rowIndex)
+            givenNames = MappedCellText(nudGivenNamesMappings, rowIndex)
+            ' Lines with neither name, such as trailing totals, are left out.
+            If surname = "" AndAlso givenNames = "" Then Continue For
+
+            payrollCode = MappedCellText(nudPayrollCodeMappings, rowIndex)
+            rateText = MappedCellText(nudRateMappings, rowIndex)
+            If Not Single.TryParse(rateText, rate) Then rate = 0
+
+            If rdoPayrollCode.Checked Then
+                staffIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(_staffList, LookupKey, payrollCode, False, False, False)
+            Else
+                newStaff = New clStaff.Entry
+                newStaff.Surname = surname
+                newStaff.FirstName = givenNames
+                staffIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, newStaff.FullName(False, False, False, False), False, False, False, _comodMain.IsPayroll(), LookupKey, False)
+            End If
+
+            UctGridConvertedData.usrRows.Add(Nothing, New Object() {True, surname, givenNames, rate,
+                                                                    MappedCellText(nudDOBMappings, rowIndex),
+                                                                    MappedCellText(nudPayGroupMappings, rowIndex),
+                                                                    MappedCellText(nudCardStatusMappings, rowIndex),
+                                                                    payrollCode,
+                                                                    MappedCellText(nudEmailMappings, rowIndex),
+                                                                    MappedCellText(nudMobileMappings, rowIndex),
+                                                                    MappedCellText(nudGenderColumnMappings, rowIndex),
+                                                                    MappedCellText(nudStartDateColumnMappings, rowIndex),
+                                                                    staffIndex <> -1})
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The text of the unconverted cell in the column a mapping box names, or "" when the box is
+    ''' 0 or names a column the file does not have.
+    ''' </summary>
+    Private Function MappedCellText(ByVal mapping As NumericUpDown, ByVal rowIndex As Integer) As String
+        Dim columnIndex As Integer = CInt(mapping.Value) - 1
+        If columnIndex < 0 OrElse columnIndex >= uctGridUnconvertedData.usrColumns.Count Then Return ""
+        Dim value As Object = uctGridUnconvertedData(columnIndex, rowIndex).Value
+        If value Is Nothing Then Return ""
+        Return value.ToString().Trim()
+    End Function
+
 End Class
 End Namespace

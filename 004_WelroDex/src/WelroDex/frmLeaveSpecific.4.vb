@@ -152,7 +152,7 @@ Partial Public Class frmLeaveSpecific
                 HoursLabels(intStripNumber).Text = ""
             Else
                 With objLeaveReq
-                    intDayIndex = GetDayIndexOf(dtCheckIfLeaveDate)
+                    intDayIndex = _comodMain.GetDayIndex(dtCheckIfLeaveDate)
 
                     ' A request with no splits looks the same as a day with no request.
                     If .Splits.Count = 0 Then

@@ -83,7 +83,7 @@ Partial Public Class frmLeaveSpecific
         For iStrip = 0 To DayCount - 1
 
             oDate = LeaveRequests(iStrip).Date
-            lDayIndex = GetDayIndexOf(oDate)
+            lDayIndex = _comodMain.GetDayIndex(oDate)
             oStripHours = _comodFiles.GarviDex.BusinessHours
 
             'draw the strip for the row 
@@ -91,7 +91,7 @@ Partial Public Class frmLeaveSpecific
                 modRolesDepts.AllRoleNames(False, PayGroup, False, lDayIndex, True), _
                 modRolesDepts.AllRoleTextColours(False, PayGroup, False, lDayIndex, True), _
                 modRolesDepts.AllRoleFillColours(False, PayGroup, False, lDayIndex, True), _
-                CType(GetAllDeptNames(), String()), CType(GetAllDeptTextColours(), Color()), modRolesDepts.AllDeptFillColours(), _
+                modRolesDepts.AllDeptNames(), modRolesDepts.AllDeptTextColours(), modRolesDepts.AllDeptFillColours(), _
                 StringTable.StringTable.GetMessageText(236272), 60, _
                 Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftTextColour), _
                 Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftFillColour), _

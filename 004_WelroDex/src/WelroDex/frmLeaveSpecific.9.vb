@@ -51,7 +51,7 @@ Partial Public Class frmLeaveSpecific
 
         staffPayGroupName = staffMember(staffIndex).PayGroup
         groupIndex = 0
-        GetDayIndexOf(StartDate)
+        _comodMain.GetDayIndex(StartDate)
         oRoles = AvailableRolesForStaff(existingUsername, False)
         staffGroups = New List(Of String)
         staffStartDateSet = staffMember(staffIndex).StartDateSet

@@ -550,5 +550,30 @@ Public Class frmNewLookClockRoleSelect
         Me.btnNoLunch.Text = "Note sent"
     End Sub
 
+
+    ''' <summary>
+    ''' Loads each department's stored picture into DeptImageList under the department name and
+    ''' shows lvDepartments, the picture list, over the department names; picking a picture selects
+    ''' the matching name through olLvSelChange.
+    ''' </summary>
+    Private Sub SetupDeptImages()
+        For Each dept As clGarviDexSettings.clDepartment In _comodFiles.Depts.Items
+            If Not String.IsNullOrEmpty(dept.Image64bit) Then
+                Using stream As New IO.MemoryStream(Convert.FromBase64String(dept.Image64bit))
+                    DeptImageList.Images.Add(dept.Name, Image.FromStream(stream))
+                End Using
+            End If
+        Next
+
+        ClockingInfo = True
+        lvDepartments.View = View.LargeIcon
+        lvDepartments.LargeImageList = DeptImageList
+        lvDepartments.MultiSelect = False
+        lvDepartments.HideSelection = False
+        lvDepartments.Dock = DockStyle.Fill
+        AddHandler lvDepartments.SelectedIndexChanged, AddressOf olLvSelChange
+        Me.sclists.Panel1.Controls.Add(lvDepartments)
+        lvDepartments.BringToFront()
+    End Sub
 End Class
 End Namespace

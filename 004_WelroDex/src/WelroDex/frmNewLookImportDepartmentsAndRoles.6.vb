@@ -398,7 +398,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
     End Function
 
     Friend Shared Sub SyncMyobSettings(ByVal companyFile As String, ByVal settings As Object)
-        ReckonApiBridge.LoadPayrollCredentials(companyFile, DirectCast(settings, clGlobalSettings.MyobSettings))
+        Global.Payroll.Integration.ReckonApiBridge.LoadPayrollCredentials(companyFile, DirectCast(settings, clGlobalSettings.MyobSettings))
     End Sub
 End Class
 End Namespace

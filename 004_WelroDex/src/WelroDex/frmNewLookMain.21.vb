@@ -288,7 +288,7 @@ Partial Public Class frmNewLookMain
                 LoadSitesAndPayrollSettings()
 
             Case StringTable.StringTable.GetMessageText(880584)
-                ShowSelectedSettings()
+                ImportAccruals()
 
             ' This text matches but performs no action.
             Case StringTable.StringTable.GetMessageText(882396)

@@ -556,5 +556,274 @@ Partial Public Class frmNewLookMain
     Friend Sub SetRosterView(ByVal value As Object)
         RosterView = DirectCast(value, RosterUi.RosterControls.RosterControl)
     End Sub
+
+    Friend Shared Sub ApplyFormLayout(ByVal form As Object)
+        Helpers2.SkinModule.SkinFormAndFitScreen(DirectCast(form, Form), True)
+    End Sub
+
+    Friend Shared Sub ApplyRosterBrandTheme(ByVal form As Object)
+        DirectCast(form, frmNewLookRosterList).UpdateBrandTheme()
+    End Sub
+
+    Friend Shared Sub ApplyTemplateBrandTheme(ByVal form As Object)
+        DirectCast(form, frmNewLookTemplateList).UpdateBrandTheme()
+    End Sub
+
+    Friend Shared Sub ApplyTimesheetBrandTheme(ByVal form As Object)
+        DirectCast(form, frmNewLookTimesheetList).UpdateBrandTheme()
+    End Sub
+
+    Friend Shared Sub ApplyRotationBrandTheme(ByVal form As Object)
+        DirectCast(form, frmNewLookRotationList).UpdateBrandTheme()
+    End Sub
+
+    Friend Shared Sub ApplyLeaveTemplateBrandTheme(ByVal form As Object)
+        DirectCast(form, frmNewLookLeaveTemplateList).UpdateBrandTheme()
+    End Sub
+
+    Friend Shared Sub ApplySalesBrandTheme(ByVal control As Object)
+        DirectCast(control, uctNewLookSales).UpdateBrandTheme()
+    End Sub
+
+    Friend Shared Sub ApplyStringSetting(ByVal staffForm As Object, ByVal storeCode As String)
+        DirectCast(staffForm, RosterForms3.NewLookStaffForm).SelectStoreByName(storeCode)
+    End Sub
+
+    Friend Shared Function CheckStateFlag(ByVal staffForm As Object) As Boolean
+        Return DirectCast(staffForm, RosterForms3.NewLookStaffForm).IsReady
+    End Function
+
+    Friend Shared Function GetWrappedObject(ByVal staffForm As Object) As Object
+        Return DirectCast(staffForm, RosterForms3.NewLookStaffForm).AllStaff
+    End Function
+
+    Friend Shared Sub BlockRefresh(ByVal view As Object)
+        DirectCast(view, RosterForms.RosterForm.ILeaveView).BlockCallsToRefreshMe()
+    End Sub
+
+    Friend Shared Function HasChangedForNewLook(ByVal view As Object) As Boolean
+        Return DirectCast(view, RosterForms.RosterForm.ILeaveView).ChangedForNewLook
+    End Function
+
+    Friend Shared Sub SetChangedForNewLook(ByVal view As Object, ByVal value As Boolean)
+        DirectCast(view, RosterForms.RosterForm.ILeaveView).ChangedForNewLook = value
+    End Sub
+
+    Friend Shared Function IsRosterPublished(ByVal view As Object) As Boolean
+        Return DirectCast(view, RosterForms.RosterForm.ILeaveView).IsPublished()
+    End Function
+
+    Friend Shared Function HasShiftsChanged(ByVal view As Object) As Boolean
+        Return DirectCast(view, RosterForms.RosterForm.ILeaveView).IsShiftsChanged()
+    End Function
+
+    Friend Shared Function SaveRosterOf(ByVal view As Object) As Boolean
+        Return DirectCast(view, RosterForms.RosterForm.ILeaveView).SaveRoster()
+    End Function
+
+    Friend Shared Function GetRosterData(ByVal view As Object) As Object
+        Return DirectCast(view, RosterForms.RosterForm.ILeaveView).GetRoster()
+    End Function
+
+    Friend Shared Function GetRosterApiV1(ByVal view As Object) As SolriNia.Core.Roster
+        Return DirectCast(view, RosterForms.RosterForm.ILeaveView).GetRosterAPIv1_0()
+    End Function
+
+    Friend Shared Sub InvokeAction(ByVal view As Object)
+        DirectCast(view, RosterUi.RosterControls.RosterControl).populateLeave()
+    End Sub
+
+    Friend Shared Sub SetDock(ByVal view As Object, ByVal value As DockStyle)
+        DirectCast(view, Control).Dock = value
+    End Sub
+
+    Friend Shared Sub SetVisible(ByVal view As Object, ByVal value As Boolean)
+        DirectCast(view, Control).Visible = value
+    End Sub
+
+    Friend Shared Function IsReferenceType(ByVal value As Object) As Boolean
+        Return value IsNot Nothing
+    End Function
+
+    Friend Shared Sub ConfigureRoster(ByVal form As Object, ByVal view As Object)
+        DirectCast(form, frmNewLookMain).SetRosterView(view)
+    End Sub
+
+    Friend Shared Function OpenRosterEditor(ByVal owner As Object, ByVal roster As Object, ByVal rosterV1 As Object, ByVal rosterV2 As Object) As Boolean
+        Return Global.RosterCalculations.RosterHelpers.ValidateRosterStaff(DirectCast(owner, Form), DirectCast(roster, clRoster), DirectCast(rosterV1, SolriNia.Core.Roster), DirectCast(rosterV2, ObsaTo.Core.Roster))
+    End Function
+
+    Friend Shared Function OpenTimesheetForPeriod(ByVal view As Object, ByVal startDate As Date, ByVal endDate As Date) As Boolean
+        Return DirectCast(view, frmNewLookTimesheet_API.INewLookTimesheet).OpenTimesheet(startDate, endDate)
+    End Function
+
+    Friend Shared Function IsTimesheetChanged(ByVal view As Object) As Boolean
+        Return DirectCast(view, frmNewLookTimesheet_API.INewLookTimesheet).ChangedForNewLook()
+    End Function
+
+    Friend Shared Function SaveTimesheetDayOf(ByVal view As Object) As Boolean
+        Return DirectCast(view, frmNewLookTimesheet_API.INewLookTimesheet).SaveTimesheetDay()
+    End Function
+
+    Friend Shared Sub CloseTimesheet(ByVal view As Object)
+        DirectCast(view, frmNewLookTimesheet_API.INewLookTimesheet).Close()
+    End Sub
+
+    Friend Shared Sub CloseForm(ByVal form As Object)
+        DirectCast(form, Form).Close()
+    End Sub
+
+    Friend Shared Sub ReloadLeaveTemplates(ByVal form As Object)
+        DirectCast(form, frmNewLookLeaveTemplateList).RefreshList()
+    End Sub
+
+    Friend Shared Sub RefreshView(ByVal control As Object)
+        DirectCast(control, Control).Refresh()
+    End Sub
+
+    Friend Shared Function CheckLicence() As Boolean
+        Return QcYjqLa0Irl0hjHtZwJ.SalonUsage.IsSalonInUse()
+    End Function
+
+    Friend Shared Function NotLicensedForOnboarding() As Boolean
+        Return Not _comodFiles.SiteSettings.StaffOnboardingEnabled
+    End Function
+
+    Friend Shared Function IsOnboardingProvisioned() As Boolean
+        Return _comodFiles.GarviDex.Flare.APIKey <> ""
+    End Function
+
+    Friend Shared Sub ClearItems(ByVal items As Object)
+        DirectCast(items, IList).Clear()
+    End Sub
+
+    Friend Shared Function GetItemAt(ByVal items As Object, ByVal index As Integer) As Object
+        Return DirectCast(items, IList)(index)
+    End Function
+
+    Friend Shared Sub CloseDebug(ByVal api As Object)
+        DirectCast(api, ObsaTo.Core).CloseDebugWindow()
+    End Sub
+
+    Friend Shared Sub CollectGarbage()
+        GC.Collect()
+    End Sub
+
+    Friend Shared Function ConvertIntToText(ByVal value As Integer) As Object
+        Return CStr(value)
+    End Function
+
+    Friend Shared Function ToText(ByVal value As Object) As Object
+        Return CStr(value)
+    End Function
+
+    ''' <summary>
+    ''' Removes the autosave image kept for the kind of roster being edited, so it is not offered
+    ''' again. The file names are the ones the roster screen writes.
+    ''' </summary>
+    Private Sub DeleteAutoSave()
+        Dim folder As String = _comodFiles.Paths.Roster(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username)
+        Dim fileName As String
+        Select Case App.RosterHelpers.RosterType
+            Case enumRosterType.NORMAL_ROSTER
+                fileName = "_Roster.Auto.Save.xml"
+            Case enumRosterType.ROTATING_ROSTER
+                fileName = "_Roster_Rotating.Auto.Save.xml"
+            Case Else
+                fileName = StringTable.StringTable.GetMessageText(780464)
+        End Select
+        If fileName <> "" AndAlso IO.File.Exists(folder & fileName) Then
+            IO.File.Delete(folder & fileName)
+        End If
+    End Sub
+
+    Friend Shared Sub TriggerUpdate(ByVal overlay As Object)
+        DirectCast(overlay, AppSettings.ControlHelpers.WaitingOverlay).ClearImage()
+    End Sub
+
+    Friend Shared Sub FinishOperation(ByVal overlay As Object)
+        DirectCast(overlay, AppSettings.ControlHelpers.WaitingOverlay).Dispose()
+    End Sub
+
+    Friend Shared Sub ForceLoginWithDetails(ByVal host As String, ByVal username As String, ByVal password As String, ByVal value As Boolean)
+        Cloud.Session.modSession.ForceLoginDetails(host, username, password, value)
+    End Sub
+
+    Friend Shared Function GetAllDepartmentsFlag(ByVal access As Object) As Boolean
+        Return DirectCast(access, clAccess).AllDepartmentsAccessible()
+    End Function
+
+    Friend Shared Function GetSystemEngineerFlag(ByVal access As Object) As Boolean
+        Return DirectCast(access, clAccess).IsSystemEngineer
+    End Function
+
+    Friend Shared Function GetPendingRequestCount(ByVal requestType As modSportal.eRequestsTypes, ByVal leaveBookingEnabled As Boolean, ByVal availabilityEnabled As Boolean) As Integer
+        Return modSportal.NumberOf_RequestsPending(requestType, leaveBookingEnabled, availabilityEnabled)
+    End Function
+
+    Friend Shared Function GetRosterPathValue(ByVal paths As Object, ByVal host As String, ByVal username As String) As String
+        Return DirectCast(paths, clPaths).Roster(host, username)
+    End Function
+
+    ''' <summary>
+    ''' The configuration text written when the point-of-sale configuration file is missing: it
+    ''' holds the sales server setting in the form ChangeAppConfigXML later updates.
+    ''' </summary>
+    Friend Shared Function GetSharedInstance() As Object
+        Return "<?xml version=""1.0"" encoding=""utf-8""?>" & vbCrLf &
+               "<configuration>" & vbCrLf &
+               "  <userSettings>" & vbCrLf &
+               "    <Ralderex_Server_Name value=""" & Security.SecurityElement.Escape(Replace(_comodFiles.GlobalSettings.POSInterfaceSettings.ServerName, "http://", "") & "/ks_db_web.asmx") & """ />" & vbCrLf &
+               "  </userSettings>" & vbCrLf &
+               "</configuration>" & vbCrLf
+    End Function
+
+    Friend Shared Function IsRebrandAaaModeEnabled() As Boolean
+        Return _comodMain.UseRebrandAAAMode()
+    End Function
+
+    Friend Shared Function PayGroupHasNoPublicHolidays(ByVal payGroup As Object) As Boolean
+        Return DirectCast(payGroup, clGroups.clPayGroup).NoPubHols()
+    End Function
+
+    Friend Shared Function PayGroupUsesLeave(ByVal payGroup As Object) As Boolean
+        Return DirectCast(payGroup, clGroups.clPayGroup).UsesAccruals()
+    End Function
+
+    Friend Shared Function RepublishOptionalRoster(ByVal siteCode As Object) As Boolean
+        Return modRosterPublishing.RosterRepublishOptional(CStr(siteCode))
+    End Function
+
+    Friend Shared Sub ResetUndoRedo(ByVal undoRedo As Object)
+        DirectCast(undoRedo, clsUndoRedo).Reset()
+    End Sub
+
+    Friend Shared Sub SetStaticFlag(ByVal value As Boolean)
+        Global.App.RosterHelpers.HasChanges = value
+    End Sub
+
+    Friend Shared Function ShowPayrollFormat(ByVal form As Object, ByVal payrollFormat As modEnums.enmPayrollFormat) As Object
+        Return DialogLauncher.PayrollDatabaseFactory.CreateDatabase(DirectCast(form, Form), payrollFormat)
+    End Function
+
+    Friend Shared Function ShowDbSettingsButton(ByVal appInfo As Object) As Boolean
+        Return DirectCast(appInfo, PayrollExporter.IAppInfo).ShowDBSettingsButton()
+    End Function
+
+    Friend Shared Function ShowDialogWithOwner(ByVal form As Object, ByVal owner As Object) As DialogResult
+        Return DirectCast(form, Form).ShowDialog(DirectCast(owner, IWin32Window))
+    End Function
+
+    Friend Shared Function ToParallelSettings(ByVal settings As Object) As Object
+        Return ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(DirectCast(settings, clGlobalSettings))
+    End Function
+
+    Friend Shared Sub UploadLocalOptions(ByVal form As Object)
+        _comodSerialise.UploadLocOptsToServer(DirectCast(form, Form))
+    End Sub
+
+    Friend Shared Function ValidateInputString(ByVal siteCode As Object) As Boolean
+        Return RosterSerialisation.RosterBridge.IsSupported(CStr(siteCode))
+    End Function
 End Class
 End Namespace

@@ -125,5 +125,9 @@ Partial Public Class frmNewLookPayroll_API
     Friend Shared Function SanitiseFileName(ByVal fileName As String) As String
         Return _comodMain.RemoveInvalidFileNameChars(fileName)
     End Function
+
+    Friend Shared Sub ShowFormForDate(ByVal form As Object, ByVal startDate As Date)
+        TimesheetHelpers.TimesheetPrinter.PrintSiteSummaries(DirectCast(form, Form), startDate)
+    End Sub
 End Class
 End Namespace

@@ -46,5 +46,13 @@ Partial Public Class frmNewLookReports
         Friend Shared Function GetRebrandMagenta() As Color
             Return Global.WelroDex.NewLook.Colours.modNewLookColours.REBRAND_MAGENTA
         End Function
+
+        ''' <summary>
+        ''' Gives the top panel the region its paint handler keeps: the region reaches 500 pixels below
+        ''' the panel, so only the top corners are rounded.
+        ''' </summary>
+        Friend Shared Sub ApplyPanelLayout(ByVal panel As Object)
+            modNewControls.SetRoundedRegionOffset(DirectCast(panel, Control), 0, 0, 0, 500, 16)
+        End Sub
 End Class
 End Namespace

@@ -31,7 +31,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
             Dim listCalcs As List(Of clGroups.clCalc) = _payGroup.Groups(intGroup).Calc
             If listCalcs IsNot Nothing AndAlso listCalcs.Count > 0 Then
                 For intCalc As Integer = 0 To _payGroup.Groups(intGroup).Calc.Count - 1
-                    If _payGroup.Groups(intGroup).Calc(intCalc).Type = clGroups.clCalc.CalcType.Head Then
+                    If _payGroup.Groups(intGroup).Calc(intCalc).Type = modEnums.enmCalcType.Set_to_be_the_same_as_column Then
                         For Each strCol As String In _payGroup.Groups(intGroup).Calc(intCalc).Cols
                             listHourCols.Add(strCol)
                         Next

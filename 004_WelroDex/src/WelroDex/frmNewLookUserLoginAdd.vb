@@ -46,5 +46,17 @@ Public Class frmNewLookUserLoginAdd
 
     End Sub
 
+    ''' <summary>
+    ''' The new-look login form in add, edit or engineer mode, as frmUserLoginAdd's constructor:
+    ''' the base controls, then this form's own, then the mode set up by Initialise.
+    ''' </summary>
+    Public Sub New(ByVal ForSysEngineer As Boolean, ByVal ForEdit As Boolean, ByVal EditDisplayName As String, ByVal EditEmailAddress As String)
+        MyBase.New()
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        Initialise(ForSysEngineer, ForEdit, EditDisplayName, EditEmailAddress)
+    End Sub
 End Class
 End Namespace

@@ -23,7 +23,7 @@ Partial Public Class frmOnboardingConfig
         ' text launches nothing.
         Dim EmailTag = txtSuggestedSuperFundUrl.Text.Replace("&", "")
         Dim MyUtils = New Utils
-        EmailTag = MyUtils.RemoveEmailTagsFromText(EmailTag)
+        EmailTag = modSportal.StripTags(EmailTag)
         EmailTag = EmailTag.Replace(Chr(160), "")
         If EmailTag <> "" Then
             Try

@@ -108,7 +108,7 @@ Partial Public Class frmOnboardingStaffManagement
             site = Nothing
         Next
 
-        If cboStore.Items.Count > 0 Then
+        If cboStore.Count > 0 Then
             cboStore(False) = 0
         End If
 

@@ -46,7 +46,9 @@ Partial Public Class frmOnboardingStaffManagement
 
         ' store incoming record
         _selectedEntry = stfRec
-        _initialEmail = stfRec.Email
+        ' A staff entry keeps its email in the extended staff file, which is read when the form is
+        ' shown (OnFormLoad2), so the email is taken from there.
+        _initialEmail = ""
 
         ' store enumerations
         Me.Editmode = Editmode
@@ -129,7 +131,7 @@ Partial Public Class frmOnboardingStaffManagement
                         .ExternalPayrollCode = stfEntry.ExternalPayrollCode
                         .FirstName = stfEntry.FirstName
                         .Gender = stfEntry.Gender
-                        .MobileNumber = stfEntry.MobileNumber
+                        .MobileNumber = _staffExt.MobileNo(stfEntry)
                         .NonPayrollStaff = stfEntry.IsNonPayrollEntry
                         .OnboardingStatus = OnBoardingStaffInfo.eOnboardingStatus.Pending
                         .PayGroup = stfEntry.PayGroup
@@ -193,6 +195,8 @@ Partial Public Class frmOnboardingStaffManagement
         InitFields()
 
         LoadStaffObject()
+
+        If _selectedEntry IsNot Nothing AndAlso _staffExt IsNot Nothing Then _initialEmail = _staffExt.Email(_selectedEntry)
 
         If _selectedStaffItem IsNot Nothing OrElse _selectedEntry IsNot Nothing Then
             ' A preselected record loads with an empty PIN, so the email-change prompt never

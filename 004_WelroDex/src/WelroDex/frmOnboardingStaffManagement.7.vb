@@ -79,7 +79,7 @@ Partial Public Class frmOnboardingStaffManagement
         frmEmailPreview = New frmOnboardingEmailPreview(sEmail, sFrom, sSubject, sBody, Nothing)
         Helpers2.SkinModule.SkinFormAndFitScreen(frmEmailPreview, True)
         ' Any result other than OK leaves the employee's status and stored record unchanged.
-        If ShowFormDialog(frmEmailPreview) = Windows.Forms.DialogResult.OK Then
+        If ShowFormDialog(frmEmailPreview, Me) = Windows.Forms.DialogResult.OK Then
             ' And evaluates both checks, not just the first. Only a non-payroll employee without
             ' the do-not-send flag becomes Sent_To_Payroll; every other case becomes Finalised.
             If IsNonPayrollStaff(CurrentOnboardEmployee) And Not IsDoNotSendToCentralisedPayroll(CurrentOnboardEmployee) Then

@@ -66,11 +66,11 @@ Partial Public Class frmSMSSend
         ' are off or none are defined.
         RemoveHandler cmbChkDepts.SelectedIndexChanged, AddressOf cmbChkDepts_SelectedIndexChanged
         If _comodFiles.Depts.Use = False Then
-            _comodFiles.SetVisible(pnlDepts, False)
+            SetControlVisible(pnlDepts, False)
             Exit Sub
         End If
         If _comodFiles.Depts.Items.Count > 0 Then
-            _comodFiles.SetVisible(pnlDepts, True)
+            SetControlVisible(pnlDepts, True)
             cmbChkDepts.Clear()
             Dim i As Integer
             Dim J As Integer = _comodFiles.Depts.Items.Count - 1
@@ -85,7 +85,7 @@ Partial Public Class frmSMSSend
             cmbChkDepts.SetSelItems()
             AddHandler cmbChkDepts.SelectedIndexChanged, AddressOf cmbChkDepts_SelectedIndexChanged
         Else
-            _comodFiles.SetVisible(pnlDepts, False)
+            SetControlVisible(pnlDepts, False)
         End If
     End Sub
 

@@ -38,6 +38,8 @@ Partial Public Class frmSettingsDBCompany
     Dim SettingsMYOB As clGlobalSettings.MyobSettings
 
     Dim _jobNumberValue As String = "Xero"
+    ''' <summary>Caption of the authorise button while a Xero file is linked; clicking it unlinks.</summary>
+    Dim _xeroUnlinkText As String = "Unlink Xero"
     Dim reckonLinkLabel As String = "Reckon"
 
     ''' <summary>

@@ -17,7 +17,7 @@ Partial Public Class frmSettingsDBCompany
 
         IsCloudSession = RunningParallel
         _payrollFormat = PayrollFormat
-        _InstanceMappings = Mappings
+        MYOB = Mappings
         ' UseCloudFile must be set before the MYOB cloud loop, which uses it to choose between
         ' matching on Id or on Name.
         UseCloudFile = UsingServerEdition
@@ -175,7 +175,7 @@ Partial Public Class frmSettingsDBCompany
                 Me.btnXeroSingleAuth.Visible = True
                 ' When FileName is empty, the button shows whatever _jobNumberValue holds at this
                 ' point, since this method does not set it.
-                Me.btnXeroSingleAuth.Text = If(FileName = "", _jobNumberValue, ReauthoriseXero)
+                Me.btnXeroSingleAuth.Text = If(FileName = "", _jobNumberValue, _xeroUnlinkText)
                 _authIdValue = Store
                 DefaultFileName = FileName
                 _fileNameValue = JobNumber

@@ -41,7 +41,7 @@ Partial Public Class frmSettingsDBCompany
 
                     ' A failed refresh leaves the combo unfilled. The Finally block still restores
                     ' the cursor.
-                    If Not db.RefreshTimesheetColumnCodeList(Me, _payrollFormat, MYOB, _comodMain.GetUserIdForPayrollSystem(MYOB), _comodMain.GetPayrollSystemPassword(MYOB), siteName, New List(Of clsPayCat), _payCategories) Then
+                    If Not db.RefreshTimesheetColumnCodeList(Me, _payrollFormat, MYOB, _comodMain.GetUserIdForPayrollSystem(MYOB), _comodMain.GetPasswordForPayrollSystem(MYOB), siteName, New List(Of clsPayCat), _payCategories) Then
                         Exit Sub
                     End If
 

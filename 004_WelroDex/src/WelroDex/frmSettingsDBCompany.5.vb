@@ -100,7 +100,7 @@ Partial Public Class frmSettingsDBCompany
             ' Categories load only while the box is empty, so repeated validation does not reload
             ' them.
             If CType(GetTrackingCategoriesBox(Me), ComboBox).Items.Count = 0 Then
-                If Me.uctStateFed(False) Then
+                If Me.chkJobNumber(False) Then
                     If DefaultFileName <> "" Then
                         LoadTrackingCategories(_authIdValue)
                     End If

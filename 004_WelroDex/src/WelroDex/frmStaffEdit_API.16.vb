@@ -58,7 +58,7 @@ Partial Public Class frmStaffEdit_API
         ' a date to convert.
         Dim AdjustFrom As Date = CDate(dtePayLevelAutoAdjustDate.Value)
         Dim CurrItem As CustomComboBoxItem = cmbPayLevel.SelectedItem
-        Dim PayLevelId As Integer = IndexOf(_comodFiles.PayLevelAutoAdjust, CurrItem.QCode)
+        Dim PayLevelId As Integer = _comodFiles.PayLevelAutoAdjust.IndexOf(CurrItem.QCode)
         ' A pay level with no auto-adjust rule leaves the selection unchanged.
         If PayLevelId = -1 Then Exit Sub
         Dim SelectMade As Boolean = False

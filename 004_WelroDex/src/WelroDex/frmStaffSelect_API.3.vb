@@ -142,7 +142,7 @@ Partial Public Class frmStaffSelect_API
         For Counter As Integer = 0 To App.RosterHelpers.CurrentStaff.Count - 1
             ' Staff unavailable on the roster end date are left out only for a standard roster
             ' type; other roster types list them anyway.
-            If Not (App.RosterHelpers.CurrentStaff(Counter).IsUnavailableOn(RosterEnd) AndAlso App.RosterHelpers.RosterType = App.RosterHelpers.RosterType2.Standard) Then
+            If Not (App.RosterHelpers.CurrentStaff(Counter).WasTerminatedBefore(RosterEnd) AndAlso App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER) Then
                 ' Qualification
                 If PayGroupCodes.Count = 0 OrElse IsStaffQualified(App.RosterHelpers.CurrentStaff(Counter).Code) Then
                     If App.RosterHelpers.CurrentStaff(Counter).IsTerminated = False Then

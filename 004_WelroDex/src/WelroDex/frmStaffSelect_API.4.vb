@@ -20,7 +20,7 @@ Partial Public Class frmStaffSelect_API
             If Not _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
                 ' A blank is still added so that the later columns keep their fixed indexes.
                 .SubItems.Add("")
-            ElseIf _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) OrElse Not staffMember.IsAdmin Then
+            ElseIf _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) OrElse Not RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(staffMember) Then
                 .SubItems.Add(staffMember.PayLevel)
             Else
                 .SubItems.Add("")

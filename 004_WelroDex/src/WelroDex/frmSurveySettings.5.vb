@@ -25,7 +25,7 @@ Partial Public Class frmSurveySettings
 
         ' The recipient address is only required and checked when sending e-mail is turned on.
         If CType(GetSendEmailCheckBox(Me), uctGroupCheck)(False) Then
-            If txtSendTo.Text = "" OrElse Not IsValidEmailAddress(txtSendTo.Text, True) Then
+            If txtSendTo.Text = "" OrElse Not Utils.ValidEmail(txtSendTo.Text, True) Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(213032), MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             End If

@@ -80,6 +80,26 @@ Partial Public Class frmViewTimesheet
         ReadLocOpts(Me, "", "")
 
     End Sub
+    ''' <summary>
+    ''' Opens the viewer at the central location, where staff and submissions are read site by site
+    ''' rather than handed in. Init reads GarviDex.CreateUnreallocTS itself, so the
+    ''' NoPrefixForUnreallocStaff flag the caller takes from it is not stored.
+    ''' </summary>
+    Public Sub New(ByVal NoPrefixForUnreallocStaff As Boolean, ByVal SortByPayrollCode As Boolean,
+                      ByVal ShowSurnameLast As Boolean, Optional ByVal StaffIndex As Integer = -1)
+        MyBase.New()
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        btnSendToTester.Visible = False
+        mbViewingAtCentral = True
+        mbShowSurnameLast = ShowSurnameLast
+        _isLoadingData = SortByPayrollCode
+        Init(StaffIndex)
+        mbStaffIndex = StaffIndex
+        ReadLocOpts(Me, "", "")
+    End Sub
+
     Protected Overridable Sub Init(ByVal StaffIndex As Integer)
         Dim tStartDate As Date
         Dim iLastIndex As Integer

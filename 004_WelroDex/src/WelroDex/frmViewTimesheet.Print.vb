@@ -260,5 +260,13 @@ Partial Public Class frmViewTimesheet
             lvwNames.Items(i).Checked = False
         Next
     End Sub
+
+    Friend Shared Function FindRowIndex(ByVal rows As Object, ByVal staffCode As Object) As Integer
+        Return Global.WelroDex.uctPays.FindRowIndex(rows, CStr(staffCode))
+    End Function
+
+    Friend Shared Sub PrintRoster(ByVal submitted As Object, ByVal startDate As Date, ByVal staff As Object, ByVal payGroup As Object, ByVal printData As Object, ByVal secondPrintData As Object)
+        Global.WelroDex.frmNewLookTimesheet_API_Faster.PrintRoster(submitted, startDate, staff, payGroup, printData, secondPrintData)
+    End Sub
 End Class
 End Namespace

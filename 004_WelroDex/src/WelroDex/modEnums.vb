@@ -181,6 +181,9 @@ Public Module modEnums
         ROLE
         START_TIME_ROLE_EMPNAME
         DEPARTMENT_CUSTOM
+        ' The pays list sorts staff by these names.
+        StaffSurname = SURNAME_OR_DISPLAY_NAME
+        StaffFirstName = FIRST_NAME_OR_DISPLAY_NAME
     End Enum
 
     <Serializable()> _
@@ -336,6 +339,8 @@ Public Module modEnums
         PRINT_BREAK_HOURS
         PRINT_BREAK_TIMES
         DO_NOT_PRINT_BREAKS
+        ' Printing the break's length, as the weekly roster calls it.
+        PRINT_BREAK_LENGTH = PRINT_BREAK_HOURS
     End Enum
 
     <Serializable()> _

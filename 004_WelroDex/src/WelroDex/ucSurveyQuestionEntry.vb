@@ -3,6 +3,16 @@ Partial Public Class ucSurveyQuestionEntry
   Inherits UserControl
 
   ''' <summary>
+  ''' An entry for one question of the survey being edited, showing that question.
+  ''' </summary>
+  Public Sub New(ByVal ThisQuestion As Surveys.SurveyQuestion)
+    InitializeComponent()
+    Me.ThisQuestion = ThisQuestion
+    TransferControls()
+    LoadControls()
+  End Sub
+
+  ''' <summary>
   ''' When a capture is in progress, each standard control is swapped for its styled copy and the
   ''' standard panel is hidden. Otherwise the styled panel is hidden instead.
   ''' </summary>

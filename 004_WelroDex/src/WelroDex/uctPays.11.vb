@@ -86,7 +86,7 @@ Partial Friend Class uctPays
             dStaffCount = 0.0!
             ' The wage total only grows when every condition holds; otherwise the label shows
             ' "0.00".
-            If mbCostsShowing AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso iStaffIndex <> -1 AndAlso Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, mTSStaff.Item(iStaffIndex), False, False) AndAlso (Not mTSStaff.Item(iStaffIndex).IsValid OrElse _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
+            If mbCostsShowing AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso iStaffIndex <> -1 AndAlso Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, mTSStaff.Item(iStaffIndex), False, False) AndAlso (Not IsStaffEntryValid(mTSStaff.Item(iStaffIndex)) OrElse _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
                 ' Always reads days 0 to 13, even for a weekly roster, so Days must hold at least
                 ' 14 entries.
                 For iDay = 0 To 13
@@ -124,7 +124,7 @@ Partial Friend Class uctPays
             sStaffCode = mPays.Days(Me.GetCurrentDayIndex()).Rows.Item(isiUseRows).StaffCode
             iFilteredStaffIndex = mTSStaff.IndexOf(sStaffCode, True)
 
-            If mbCostsShowing AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso iFilteredStaffIndex <> -1 AndAlso Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, mTSStaff.Item(iFilteredStaffIndex), False, False) AndAlso (Not mTSStaff.Item(iFilteredStaffIndex).IsValid OrElse _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
+            If mbCostsShowing AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso iFilteredStaffIndex <> -1 AndAlso Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, mTSStaff.Item(iFilteredStaffIndex), False, False) AndAlso (Not IsStaffEntryValid(mTSStaff.Item(iFilteredStaffIndex)) OrElse _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
                 dAsCount += mPays.Days(Me.GetCurrentDayIndex()).Rows.Item(isiUseRows).GetTotalDayWage(Me.GetDepartmentFilter)
             End If
         Next

@@ -109,7 +109,7 @@ Partial Class uctPays
                 mTSStaff = App.RosterHelpers.CurrentStaff
             End If
 
-            RosterPrinting2.RosterPrintHelper.FillHoursSummary(App.RosterHelpers.CurrentUsername,
+            RosterPrinting2.RosterPrintHelper.PrintRoster(App.RosterHelpers.CurrentUsername,
                                                                mTSStaff,
                                                                lvwSummary,
                                                                GetDepartmentFilter(),
@@ -136,7 +136,7 @@ Partial Class uctPays
 
             ' The flag is true only while the scroll value is reset to 0.
             mbIgnoreScroll = True
-            VScrollBar1.Value = 0
+            vscRoster.Value = 0
             mbIgnoreScroll = False
 
             ' During capture the strip container is not moved onto the selected tab.

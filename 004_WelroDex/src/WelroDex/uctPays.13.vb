@@ -39,7 +39,7 @@ Partial Friend Class uctPays
 
       Exit Sub
 
-    ElseIf vsbRoster Is Nothing Then
+    ElseIf vscRoster Is Nothing Then
 
       Exit Sub
 
@@ -229,7 +229,7 @@ Partial Friend Class uctPays
       mTSStaff = App.RosterHelpers.CurrentStaff
     End If
 
-    RosterPrinting2.RosterPrintHelper.FillPaysList(App.RosterHelpers.CurrentUsername, mTSStaff, lvSummary, GetDepartmentFilter(), App.RosterHelpers.RosterDate, chkIncludeWorkedHoursOnly.Checked, mRoster, mSubmitted, radHours.Checked)
+    RosterPrinting2.RosterPrintHelper.PrintRoster(App.RosterHelpers.CurrentUsername, mTSStaff, lvwSummary, GetDepartmentFilter(), App.RosterHelpers.RosterDate, chkIncludeWorkedHoursOnly.Checked, mRoster, mSubmitted, radHours.Checked)
 
     RefreshHourLabel()
 

@@ -229,7 +229,7 @@ Partial Friend Class uctPays
         InitialiseRosterAndTimeStrips()
 
         LV = GetSummaryListView(Me)
-        RosterPrinting2.RosterPrintHelper.FillStaffHoursSummary(App.RosterHelpers.CurrentUsername, mTSStaff, LV, GetDepartmentFilter(), App.RosterHelpers.RosterDate, CType(GetIncludeWorkedHoursOnlyCheckBox(Me), CheckBox).Checked, mRoster, mSubmitted, CType(GetHoursRadioButton(Me), RadioButton).Checked)
+        RosterPrinting2.RosterPrintHelper.PrintRoster(App.RosterHelpers.CurrentUsername, mTSStaff, LV, GetDepartmentFilter(), App.RosterHelpers.RosterDate, CType(GetIncludeWorkedHoursOnlyCheckBox(Me), CheckBox).Checked, mRoster, mSubmitted, CType(GetHoursRadioButton(Me), RadioButton).Checked)
         SetSummaryListView(Me, LV)
 
         RefreshHourLabel()
@@ -240,7 +240,7 @@ Partial Friend Class uctPays
 
         ' The layout is applied last, once every control it arranges exists.
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            ControlHelpers.ControlHelper.ApplyLayout(Me)
+            ControlTools.ControlLayout.Apply(Me)
         End If
 
     End Sub

@@ -77,7 +77,7 @@ Partial Friend Class uctPays
                         ' department. Without this it would never match a department filter and
                         ' would be dropped.
                         If SplitToCopy.Department = "" AndAlso GetDepartmentFilter.Count > 0 Then
-                            SplitToCopy.Department = clTimeCard.GetFirstDepartment(Cloud.Session.modSession.Username, mPays.Days(Day).Rows(iRow).StaffCode)
+                            SplitToCopy.Department = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, mPays.Days(Day).Rows(iRow).StaffCode)
                         End If
                         If GetDepartmentFilter.Count = 0 OrElse GetDepartmentFilter.Contains(SplitToCopy.Department) Then
                             NewRow.PaidSplits.Add(New clPays.clSplit(SplitToCopy.Span, SplitToCopy.OptAllow, SplitToCopy.RoleType, SplitToCopy.Department))
@@ -167,7 +167,7 @@ Partial Friend Class uctPays
         If ControlHelpers.CaptureInProgress = False AndAlso tbcPays.SelectedTab.Name = CType(GetHoursTabPage(Me), Control).Name Then
             If mTSStaff Is Nothing Then mTSStaff = RosterHelpers.CurrentStaff
             lvwRet = lvwSummary
-            RosterPrintHelper.UpdateView(RosterHelpers.CurrentUsername, mTSStaff, lvwRet, GetDepartmentFilter, RosterHelpers.RosterDate, chkIncludeWorkedHoursOnly.Checked, mRoster, mSubmitted, radHours.Checked)
+            RosterPrintHelper.PrintRoster(RosterHelpers.CurrentUsername, mTSStaff, lvwRet, GetDepartmentFilter, RosterHelpers.RosterDate, chkIncludeWorkedHoursOnly.Checked, mRoster, mSubmitted, radHours.Checked)
             lvwSummary = lvwRet
 
             RefreshHourLabel()

@@ -266,5 +266,141 @@ Partial Friend Class uctPays
     Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
         Return Global.WelroDex._comodMain.UseRebrandDarkMode()
     End Function
+
+    ''' <summary>The day notes label's heading, kept in the designer field _lblDailyHoursHeading.</summary>
+    Public Property lblDailyHoursHeading As System.Windows.Forms.Label
+        Get
+            Return _lblDailyHoursHeading
+        End Get
+        Set(ByVal value As System.Windows.Forms.Label)
+            _lblDailyHoursHeading = value
+        End Set
+    End Property
+
+    Friend Shared Function GetShiftParent(ByVal target As Object) As Control
+        Return DirectCast(target, uctPays).GetShiftControlParent()
+    End Function
+
+    Friend Shared Function FindControlByName(ByVal controls As Object, ByVal name As Object) As Object
+        Return DirectCast(controls, Control.ControlCollection)(CStr(name))
+    End Function
+
+    Friend Shared Function IsGreaterObject(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Boolean
+        Return Microsoft.VisualBasic.CompilerServices.Operators.CompareObject(left, right, textCompare) > 0
+    End Function
+
+    Friend Shared Sub SetStripDefaultDepartment(ByVal strip As Object, ByVal department As Object)
+        DirectCast(strip, RosterStrip).SetDefaultDepartment(CStr(department))
+    End Sub
+
+    ''' <summary>The staff member's first department on the site.</summary>
+    Friend Shared Function JoinStringPair(ByVal siteName As String, ByVal staffCode As String) As Object
+        Return RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(siteName, staffCode)
+    End Function
+
+    Friend Shared Function GetRowMinutesPaid(ByVal row As Object) As Integer
+        Return DirectCast(row, clPays.clRow).MinutesPaid()
+    End Function
+
+    ''' <summary>Whether the staff member's wages are hidden from users who are not administrators.</summary>
+    Friend Shared Function IsStaffEntryValid(ByVal staffEntry As Object) As Boolean
+        Return RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(DirectCast(staffEntry, clStaff.Entry))
+    End Function
+
+    Friend Shared Function ReadCurrentDayIndex(ByVal target As Object) As Integer
+        Return DirectCast(target, uctPays).GetCurrentDayIndex()
+    End Function
+
+    Friend Shared Function CreateColorFromRgbCode(ByVal argb As Integer) As Color
+        Return Color.FromArgb(argb)
+    End Function
+
+    ''' <summary>The x position of a time within the strip.</summary>
+    Friend Shared Function TimeToTextLength(ByVal strip As Object, ByVal time As clTime) As Integer
+        Return DirectCast(strip, RosterStrip).GetTimeX(time)
+    End Function
+
+    Friend Shared Function ShowsOvertimeIndicator(ByVal colours As Object) As Boolean
+        Return DirectCast(colours, clColours).IndicateOT
+    End Function
+
+    Friend Shared Function CheckSecondWeekOfFortnight(ByVal isFortnightly As Boolean, ByVal startDate As Date, ByVal startDateOfFirstTimesheet As Date) As Boolean
+        Return _comodMain.IsSecondWeekOfFortnight(isFortnightly, startDate, startDateOfFirstTimesheet)
+    End Function
+
+    Friend Shared Function AddSubmittedRowIfNew(ByVal rows As Object, ByVal staffCode As String, ByVal isNonPayrollEntry As Boolean) As clSubmitted.clRow
+        Return DirectCast(rows, clSubmitted.clRows).AddIfNew(staffCode, isNonPayrollEntry)
+    End Function
+
+    Friend Shared Function UseAwardForSubmitted(ByVal submitted As clSubmitted, ByVal siteCustomisedAward As ObsaTo.Core.CustomisedAward) As ObsaTo.Core.CustomisedAward
+        Return _comodMain.UseCustomisedAwardFromTimesheetOrServer(submitted, siteCustomisedAward)
+    End Function
+
+    Friend Shared Function MergeStaffClockTimes(ByVal staff As clStaff, ByVal clockTimes As Object, ByVal clockTimesToMerge As Object) As clClockTimes
+        Return _comodMain.MergeClockTimes(staff, DirectCast(clockTimes, clClockTimes), DirectCast(clockTimesToMerge, clClockTimes))
+    End Function
+
+    ''' <summary>The timesheet of the period before the roster, for the allocation's carry-over.</summary>
+    Friend Shared Function OpenRosterPreview(ByVal form As Object, ByVal rosterDate As Date, ByVal emptyOnFailure As Boolean) As clSubmitted
+        Return App.RosterHelpers.GetSubmittedForPrinting(DirectCast(form, Form), rosterDate, emptyOnFailure)
+    End Function
+
+    Friend Shared Sub FillPays(ByVal pays As clPays, ByVal roster As clRoster, ByVal clockWeek1 As Object, ByVal clockWeek2 As Object, ByVal submitted As clSubmitted)
+        pays.Fill(roster, DirectCast(clockWeek1, clClockTimes), DirectCast(clockWeek2, clClockTimes), submitted)
+    End Sub
+
+    Friend Shared Function GetPayRowCount(ByVal rows As Object) As Integer
+        Return DirectCast(rows, System.Collections.ICollection).Count
+    End Function
+
+    Friend Shared Function IsTerminatedBefore(ByVal staffEntry As Object, ByVal beforeDate As Date) As Boolean
+        Return DirectCast(staffEntry, clStaff.Entry).WasTerminatedBefore(beforeDate)
+    End Function
+
+    Friend Shared Function GetButtonListPanel(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).NewLookDayStrip()
+    End Function
+
+    Friend Shared Function GetDayGroupPanel(ByVal target As Object) As Control
+        Return DirectCast(target, uctPays)._grpDay
+    End Function
+
+    Friend Shared Function GetDeptFillColours() As Object
+        Return modRolesDepts.AllDeptFillColours()
+    End Function
+
+    Friend Shared Function GetToolTip(ByVal target As Object) As Object
+        Return DirectCast(target, uctPays).tipMain
+    End Function
+
+    Friend Shared Function FindPayRowIndex(ByVal rows As Object, ByVal staffCode As String) As Integer
+        Return DirectCast(rows, clPays.clRows).IndexOf(staffCode)
+    End Function
+
+    Friend Shared Function FindRowIndex(ByVal rows As Object, ByVal staffCode As String) As Integer
+        Return DirectCast(rows, clSubmitted.clRows).IndexOf(staffCode)
+    End Function
+
+    Friend Shared Sub ClearStripIndicators(ByVal strip As Object)
+        DirectCast(strip, RosterStrip).ClearIndicators()
+    End Sub
+
+    Friend Shared Function BlackColour() As Color
+        Return Color.Black
+    End Function
+
+    Friend Shared Function ColorFromRgb(ByVal red As Integer, ByVal green As Integer, ByVal blue As Integer) As Color
+        Return Color.FromArgb(red, green, blue)
+    End Function
+
+    ''' <summary>Saves the local options (the layout choices just made on the form).</summary>
+    Friend Shared Sub SaveFormLayout(ByVal form As Form)
+        _comodSerialise.WriteLocOpts(form)
+    End Sub
+
+    ''' <summary>True while the control is being shown in the designer, where it paints nothing.</summary>
+    Friend Shared Function IsComponentValid(ByVal control As Object) As Boolean
+        Return DirectCast(control, Control).Site IsNot Nothing AndAlso DirectCast(control, Control).Site.DesignMode
+    End Function
 End Class
 End Namespace

@@ -31,7 +31,7 @@ Partial Friend Class uctRosterAPIv2_0
             ' Controls 984 pixels tall or more get the large selector height, and shorter ones get
             ' the small height.
             SHIFT_SELECTOR_HEIGHT = If(Me.Height >= 984, NEW_LOOK_LARGE_SHIFT_SELECTOR_HEIGHT, NEW_LOOK_SMALL_SHIFT_SELECTOR_HEIGHT)
-            ControlHelpers.ControlHelper.SuspendDrawing(Me)
+            ControlTools.ControlLayout.SuspendDrawing(Me)
         Else
             SHIFT_SELECTOR_WIDTH = Me.Width - SHIFT_SELECTOR_WIDTH_OFFSET
         End If
@@ -292,7 +292,7 @@ Partial Friend Class uctRosterAPIv2_0
         End If
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            ControlHelpers.ControlHelper.ResumeDrawing(Me)
+            ControlTools.ControlLayout.ResumeDrawing(Me)
         End If
 
     End Sub

@@ -48,6 +48,15 @@ Namespace RosterComparisons
             Return (GetRosterDifferencesV2_1(a, b, tDeps).Count > 0)
         End Function
 
+        ''' <summary>
+        ''' True when the roster differs from the copy published for its start date, within the
+        ''' departments the user can reach.
+        ''' </summary>
+        Public Function HasRosterChanges(ByVal r As ObsaTo.Core.Roster) As Boolean
+            Dim published As ObsaTo.Core.Roster = WelroDex.modRosterPublishing.GetPublishedRosterSnapShot(WelroDex.Cloud.Session.modSession.Username, r.StartDate, True)
+            Return HasDifferencesV2_1(published, r, WelroDex._comodFiles.Access.AccessibleDepartments())
+        End Function
+
 
         Public Function GetRosterDifferences(ByVal a As clRoster, ByVal b As clRoster, ByVal tDeps As List(Of String)) As Generic.SortedList(Of String, String)
             Dim tChange As New Generic.SortedList(Of String, DifferenceCell)
