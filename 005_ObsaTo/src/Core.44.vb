@@ -171,6 +171,8 @@ Partial Public Class Core
     Public Enum TimesheetType
         ORIGINAL = 0
         PAYROLL = 1
+        ' A site's own timesheet, as the payroll merge reads it.
+        TIMESHEET = ORIGINAL
     End Enum
 
     <Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)>

@@ -12,11 +12,11 @@ Partial Class PrintOptionsForm
 
     Public WithEvents btnPageSetup As Button
 
-    Public WithEvents docPrint As System.Drawing.Printing.PrintDocument
+    Public WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
 
-    Public WithEvents dlgPrint As System.Windows.Forms.PrintDialog
+    Public WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Public WithEvents fbdMain As System.Windows.Forms.FolderBrowserDialog
+    Public WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
     Public WithEvents chkOpt As System.Windows.Forms.CheckBox
     Public WithEvents chkOpt2 As System.Windows.Forms.CheckBox
     Public WithEvents pnlDepts As System.Windows.Forms.Panel

@@ -15,6 +15,8 @@ Friend Class SplashForm
     Public _loginAttempted As Boolean
     Public _showLoginPrompt As Boolean
     Public _closeRequested As Boolean
+    ''' <summary>Set when the splash closed for an upgrade instead of going on to the program.</summary>
+    Public _cancelled As Boolean
 #End Region
 
 #Region "Form Show"
@@ -90,6 +92,7 @@ Friend Class SplashForm
                 If Not UpgradeUtilsv2_0.modAPIUpgradev2_0.UpgradeIfRequired(BridaToAPIv2_0, Me, pbrCloudProgress, GetNewLookProgressBar(), AppCredentials.Username, My.Application.Info.DirectoryPath, upgradeAvailable, False, False) Then
                     Close()
                     _closeRequested = True
+                    _cancelled = True
                     Exit Sub
                 End If
 
@@ -98,6 +101,7 @@ Friend Class SplashForm
                     _comodUpgrade.ProcessUpgrade(Me, upgradeArgs, False)
                     Close()
                     _closeRequested = True
+                    _cancelled = True
                     Exit Sub
                 End If
             End If

@@ -7,8 +7,8 @@ Partial Friend Class RosterPrintForm
     Public WithEvents btnClose As System.Windows.Forms.Button
     Public WithEvents btnExport As System.Windows.Forms.Button
     Public WithEvents btnPageSetup As System.Windows.Forms.Button
-    Public WithEvents docPrint As System.Drawing.Printing.PrintDocument
-    Public WithEvents dlgPrint As System.Windows.Forms.PrintDialog
+    Public WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+    Public WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
     Public WithEvents fbdMain As System.Windows.Forms.FolderBrowserDialog
     Public WithEvents chkPrintColours As System.Windows.Forms.CheckBox
     Public WithEvents butScrnPrint As System.Windows.Forms.Button

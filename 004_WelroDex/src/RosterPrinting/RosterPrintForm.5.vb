@@ -14,9 +14,9 @@ Partial Friend Class RosterPrintForm
         End If
 
         If ParentForm IsNot Nothing Then
-            btnScreenPrint.Visible = True
+            butScrnPrint.Visible = True
         Else
-            btnScreenPrint.Visible = False
+            butScrnPrint.Visible = False
         End If
 
         ' Sizing is left alone while a capture is in progress.
@@ -44,8 +44,8 @@ Partial Friend Class RosterPrintForm
     End Sub
 
     Private Sub ApplySelectAll(sender As Object, e As EventArgs)
-        For i As Integer = 0 To clbDepartments.Items.Count - 1
-            clbDepartments.SetItemChecked(i, chkSelectAll.Checked)
+        For i As Integer = 0 To chkDepartmentsList.Items.Count - 1
+            chkDepartmentsList.SetItemChecked(i, chkSelectAll.Checked)
         Next
     End Sub
 
@@ -162,7 +162,7 @@ Partial Friend Class RosterPrintForm
             _comodSerialise.ReadLocOpts(Me, "", "")
             ' Stored inverted: the checkbox excludes non-worked hours, while the setting includes
             ' them.
-            _comodFiles.LocOpts.Roster.IncludeNonWorkedHoursInPays = Not chkExcludeNonWorkedHours.Checked
+            _comodFiles.LocOpts.Roster.IncludeNonWorkedHoursInPays = Not chkOnlyInclude.Checked
             _comodSerialise.WriteLocOpts(Me)
         End If
     End Sub

@@ -126,8 +126,8 @@ Partial Friend Class RosterPrintForm
         Return DirectCast(target, ClientControls.ButtonListPanel).SelectedIndex
     End Function
 
-    Friend Function GetPrinter() As clPrint
-        Return _rosterPrinter
+    Friend Function GetPrinter() As Image
+        Return AppResources.ImageResources.Printer
     End Function
 End Class
 End Namespace

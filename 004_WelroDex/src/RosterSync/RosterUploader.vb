@@ -478,6 +478,22 @@ Module RosterUploader
         Public Status As String
         Public Reference As String
         Public Id As Integer
+        ''' <summary>
+        ''' The person behind the entry, as the staff import reads it: status, payroll number and
+        ''' names.
+        ''' </summary>
+        Public Person As PersonDetails
+        Public DateOfBirth As String
+    End Class
+
+    ''' <summary>
+    ''' Status is compared with the same active text as RosterEntry.Status.
+    ''' </summary>
+    Public Class PersonDetails
+        Public Status As String
+        Public EmployeeNumber As Integer
+        Public Surname As String
+        Public FirstName As String
     End Class
 
 End Module

@@ -158,7 +158,7 @@ Partial Public Class RosterStripAPIv2_0
 
     Private DeptRoleLink As Collection
     Private RoleDeptLink As Collection
-    Private LockedSplits As Shift
+    Private LockedSplits As ObsaTo.Core.Roster.Shift
     Private mAllRoles As List(Of RoleInfo)
     Private mAllowedOptAllowRoles As List(Of String)
     Private msDefaultRole As String

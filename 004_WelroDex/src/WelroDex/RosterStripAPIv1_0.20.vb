@@ -225,6 +225,19 @@ Partial Public Class RosterStripAPIv1_0
             Me.Split = InValue
             Me.Label = InLabel
         End Sub
+        ''' <summary>The piece's invalid-reason text ("" when valid), carried through the sort.</summary>
+        Public ReadOnly Property Validity As String
+            Get
+                Return Label
+            End Get
+        End Property
+        ''' <summary>Orders entries by their piece's start time, the same order as CompareSplits.</summary>
+        Public Shared Function Compare(ByVal x As RosterEntry, ByVal y As RosterEntry) As Integer
+            Return CompareSplits(x.Split, y.Split)
+        End Function
+        Public Shared Function CompareSplits(ByVal x As SolriNia.Core.Split, ByVal y As SolriNia.Core.Split) As Integer
+            Return Date.Compare(x.StartTime, y.StartTime)
+        End Function
     End Class
 
     Private Class RosterContext

@@ -66,7 +66,7 @@ Partial Public Class RosterStripAPIv1_0
         Temp.Sort(AddressOf RosterEntry.Compare)
 
         ' Apply to the real list
-        ShiftRef.Splits.Sort(AddressOf Core.Split.Compare)
+        ShiftRef.Splits.Sort(AddressOf RosterEntry.CompareSplits)
 
         ' Rebuild the validity list
         msInvalid = New List(Of String)

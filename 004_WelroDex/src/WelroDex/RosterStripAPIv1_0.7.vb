@@ -63,7 +63,7 @@ Partial Public Class RosterStripAPIv1_0
       While st <= en
          ' The first block whose ContainsX matches wins. The result is -1 when none match or there
          ' are no blocks.
-         If mBlocks(st).ContainsX(X) Then
+         If mBlocks(st).PointIsInBlock(X) Then
             ret = st
             Exit While
          End If
@@ -171,7 +171,7 @@ Partial Public Class RosterStripAPIv1_0
          ' Alternate-row shading and the dark-mode background apply only while a capture is in
          ' progress.
          If mbIsAltRow Then
-            altShadeLeft = ColorFromValue(Standard.NewLookAltBackColor)
+            altShadeLeft = ColorFromValue(_comodFiles.Colours.Standard.NewLookAltBackColor)
             If ENABLE_REBRAND AndAlso IsRebrandDarkMode() Then
                altShadeLeft = modNewLookColours.ALT_ROW
             End If
@@ -236,8 +236,8 @@ Partial Public Class RosterStripAPIv1_0
       '
       If mClockMarks IsNot Nothing Then
          penModified = New Pen(Brushes.Blue, 2)
-         colClockIn = ColorFromValue(Standard.ClockInLineColor)
-         colClockOut = ColorFromValue(Standard.ClockOutLineColor)
+         colClockIn = ColorFromValue(_comodFiles.Colours.Standard.ClockInLineColor)
+         colClockOut = ColorFromValue(_comodFiles.Colours.Standard.ClockOutLineColor)
          penClockIn = New Pen(colClockIn, 2)
          penClockOut = New Pen(colClockOut, 2)
          brushClockIn = New SolidBrush(colClockIn)

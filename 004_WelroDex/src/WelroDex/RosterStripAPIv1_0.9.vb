@@ -107,7 +107,7 @@ Partial Public Class RosterStripAPIv1_0
                     If wid > 0 Then
                         ' Overtime fills the lower half, e.g. Height 22 puts it at y + 10 with
                         ' height 10.
-                        gr.FillRectangle(New SolidBrush(mIndicators(iEnd).BackColor), x1, y + CInt((Me.Height - 2) / 2), wid, CInt((Me.Height - 2) / 2))
+                        gr.FillRectangle(New SolidBrush(mIndicators(iEnd).Colour), x1, y + CInt((Me.Height - 2) / 2), wid, CInt((Me.Height - 2) / 2))
                     End If
                 End If
             Next

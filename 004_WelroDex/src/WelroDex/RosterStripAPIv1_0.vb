@@ -111,7 +111,7 @@ Partial Public Class RosterStripAPIv1_0
 
     Public ShiftRef As SolriNia.Core.Shift  'when the render is used, can be used to store reference to prior, after or shift being displayed. 
 
-    Friend Shared Function GetResourceString(ByVal id As Integer) As Object
+    Friend Shared Function GetResourceString(ByVal id As Integer) As String
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
 
@@ -159,7 +159,7 @@ Partial Public Class RosterStripAPIv1_0
         Return DirectCast(target, RosterStripAPIv1_0).tsmiInsertIntoShift
     End Function
 
-    Friend Shared Function GetItemName(ByVal target As Object) As Object
+    Friend Shared Function GetItemName(ByVal target As Object) As String
         Return DirectCast(target, ToolStripItem).Name
     End Function
 
@@ -246,5 +246,57 @@ Partial Public Class RosterStripAPIv1_0
     Friend Shared Function GetItemTag(ByVal target As Object) As Object
         Return DirectCast(target, ToolStripItem).Tag
     End Function
+
+    Friend Shared Function GetSearchSeparator(ByVal target As Object) As ToolStripItem
+        Return DirectCast(target, RosterStripAPIv1_0).tstbSearchSeperator
+    End Function
+
+    Friend Shared Sub ShowDropDown(ByVal menu As Object, ByVal owner As Control, ByVal x As Integer, ByVal y As Integer)
+        DirectCast(menu, ContextMenuStrip).Show(owner, x, y)
+    End Sub
+
+    Friend Shared Function AreCursorsEqual(ByVal first As Object, ByVal second As Cursor) As Boolean
+        Return Object.Equals(first, second)
+    End Function
+
+    ''' <summary>The local computer, whose Keyboard gives the Shift and Ctrl state.</summary>
+    Friend Shared Function GetDefaultValue() As Devices.Computer
+        Return My.Computer
+    End Function
+
+    ''' <summary>Late-bound "a > b", as the menu item tags hold boxed indexes.</summary>
+    Friend Shared Function IsObjectGreater(ByVal first As Object, ByVal second As Object, ByVal textCompare As Boolean) As Boolean
+        Return CompilerServices.Operators.ConditionalCompareObjectGreater(first, second, textCompare)
+    End Function
+
+    ''' <summary>The pointer over a mobile clock mark, which opens its map position when clicked.</summary>
+    Friend Shared Function GetExternalValue() As Cursor
+        Return Cursors.Hand
+    End Function
+
+    Private Shared Function IndexOfDepartment(ByVal departments As clDepartments, ByVal name As String) As Integer
+        Return departments.Items.IndexOf(name)
+    End Function
+
+    Friend Shared Function IsTimeAtOrAfter(ByVal first As Object, ByVal second As Object) As Boolean
+        Return DirectCast(first, clTime) >= DirectCast(second, clTime)
+    End Function
+
+    Private Shared Function GetStartTimePosition(ByVal blocks As clBlocks, ByVal time As clTime) As Integer
+        Return blocks.StartTimePos(time)
+    End Function
+
+    Private Shared Function ColorFromValue(ByVal argb As Integer) As Color
+        Return Color.FromArgb(argb)
+    End Function
+
+    ''' <summary>The lighter top of a piece's gradient fill.</summary>
+    Private Shared Function GetLighterColor(ByVal colour As Color) As Color
+        Return ControlPaint.Light(colour)
+    End Function
+
+    Friend Shared Sub SetToolTipText(ByVal tip As Object, ByVal target As Control, ByVal text As String)
+        DirectCast(tip, ToolTip).SetToolTip(target, text)
+    End Sub
 End Class
 End Namespace

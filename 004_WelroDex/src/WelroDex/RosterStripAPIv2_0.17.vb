@@ -51,7 +51,7 @@ Partial Public Class RosterStripAPIv2_0
 
         For iLoop = 0 To iEndOfIndex
             ' Locked splits stay where they are while the rest of the shift moves.
-            If Not IsSplitLocked(ShiftRef.Splits(iLoop)) Then
+            If Not IsLocked(ShiftRef.Splits(iLoop)) Then
                 sSpan = GetSpan(iLoop, mInit.[Date])
 
                 sNewSpan = sSpan + (blocksMoved * mInit.FirstSlot)
@@ -91,7 +91,7 @@ Partial Public Class RosterStripAPIv2_0
         ' As in MoveShift, keep the sub-block remainder for the next move.
         mAction.OriginIndex += mBlocks.IntervalWidth * blocksMoved
 
-        If Not IsSplitLocked(ShiftRef.Splits(mAction.FirstMinute)) Then
+        If Not IsLocked(ShiftRef.Splits(mAction.FirstMinute)) Then
             If sShiftSpan <> sSpan Then
                 ShiftRef.Splits(mAction.FirstMinute).StartTime = sShiftSpan.StartTime.ToDate(mInit.[Date], False)
                 ShiftRef.Splits(mAction.FirstMinute).EndTime = sShiftSpan.EndTime.ToDate(mInit.[Date], False)

@@ -64,7 +64,7 @@ Partial Public Class RosterStripAPIv2_0
                     ' their value.
                     For n As Integer = 0 To lv.Count - 1
                         If lv(n).API_ID = optId Then
-                            If lv(n).Ptype = ObsaTo.Core.PeriodType.Segment Then
+                            If lv(n).Ptype = ObsaTo.Core.AllowancePromptType.Duration Then
                                 input.Val = CStr(minutes)
                             End If
                             Exit For
@@ -94,7 +94,7 @@ Partial Public Class RosterStripAPIv2_0
 
                         For k As Integer = 0 To lv.Count - 1
                             If lv(k).API_ID = otherOptId Then
-                                If lv(k).Ptype = ObsaTo.Core.PeriodType.Segment Then
+                                If lv(k).Ptype = ObsaTo.Core.AllowancePromptType.Duration Then
                                     otherInput.Val = CStr(otherMinutes)
                                 End If
                                 Exit For

@@ -33,7 +33,7 @@ Partial Public Class RosterStripAPIv2_0
                 ' Walks backwards so RemoveAt does not shift the items not yet visited; splits for
                 ' which AutoBreak is true are kept.
                 For i As Integer = ShiftRef.Splits.Count - 1 To 0 Step -1
-                    If Not AutoBreak(ShiftRef.Splits(i)) Then
+                    If Not IsLocked(ShiftRef.Splits(i)) Then
                         ShiftRef.Splits.RemoveAt(i)
                     End If
                 Next

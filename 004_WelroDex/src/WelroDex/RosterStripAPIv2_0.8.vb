@@ -39,7 +39,7 @@ Partial Public Class RosterStripAPIv2_0
         BlockContaining = -1
         If mBlocks Is Nothing Then Exit Function
         For K = 0 To mBlocks.Count - 1
-            If mBlocks(K).Contains(X) Then
+            If mBlocks(K).PointIsInBlock(X) Then
                 BlockContaining = K
                 Exit For
             End If

@@ -95,5 +95,58 @@ Partial Public Class RosterStripAPIv2_0
 
     End Sub
 
+    ''' <summary>
+    ''' The surface the strip's staff and splits are drawn on, which the branded theme colours
+    ''' along with the roster's side panels. The strip draws itself, so this is the strip.
+    ''' </summary>
+    Friend ReadOnly Property mpnlSearchStaff As Control
+        Get
+            Return Me
+        End Get
+    End Property
+
+    ' Helpers for the strip's own code.
+
+    Private Shared Function FormatPeriod(ByVal span As clPeriod, ByVal shortTimes As Boolean) As String
+        Return span.ToString(shortTimes)
+    End Function
+
+    Friend Shared Function GetToolTipMain(ByVal target As Object) As Object
+        Return DirectCast(target, RosterStripAPIv2_0).tipMain
+    End Function
+
+    ''' <summary>The pointer over a mobile clock mark, which opens its map position when clicked.</summary>
+    Private Shared Function GetLookupDefaultValue() As Cursor
+        Return Cursors.Hand
+    End Function
+
+    Private Shared Function IsRoleAssigned(ByVal role As Object) As Boolean
+        Return role IsNot Nothing AndAlso CStr(role) <> ""
+    End Function
+
+    ''' <summary>A piece with no length (start equal to end) is blank and is not copied.</summary>
+    Private Shared Function IsBlankSplit(ByVal split As Object) As Boolean
+        Return split Is Nothing OrElse CDate(split.StartTime) = CDate(split.EndTime)
+    End Function
+
+    Private Shared Function IsEmpty(ByVal split As Object) As Boolean
+        Return IsBlankSplit(split)
+    End Function
+
+    ''' <summary>
+    ''' The Clear menu item: with the action text it stands for the host's action; otherwise it
+    ''' removes the piece under the pointer.
+    ''' </summary>
+    Private Sub tsmiClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If CType(sender, ToolStripMenuItem).Text = msActionText Then
+            RaiseEvent ActionClicked(Me)
+        ElseIf ShiftRef IsNot Nothing AndAlso mAction.FirstMinute >= 0 AndAlso mAction.FirstMinute < ShiftRef.Splits.Count Then
+            ShiftRef.Splits.RemoveAt(mAction.FirstMinute)
+            SetShiftEndType()
+            Refresh()
+            RaiseEvent SelectionChanged(Me)
+        End If
+        RaiseEvent BackupRosterStrip(Me, Nothing)
+    End Sub
 End Class
 End Namespace

@@ -73,9 +73,9 @@ Partial Public Class frmStaffEdit_API
             mintAgeToCalc = -1
 
             Try
-                mdteTemp = CDate(mDTP_dob.Value)
+                mdteTemp = CDate(dteDOB.Value)
 
-                mintAgeToCalc = CalculateEntryAge(New clStaff.Entry With {.DOB = CDate(mDTP_dob.Value)}, Date.Now)
+                mintAgeToCalc = CalculateEntryAge(New clStaff.Entry With {.DOB = CDate(dteDOB.Value)}, Date.Now)
             Catch ex As Exception
             End Try
 
@@ -265,6 +265,19 @@ Partial Public Class frmStaffEdit_API
 
     End Sub
 
+    ' Helpers for LoadRateGrid and the store selection, standing for the project's own calls.
 
+    ' The store combo shows full site names, so the index is looked up by full name.
+    Private Shared Function FindSiteIndexByFullName(ByVal sites As Object, ByVal fullSiteName As String) As Integer
+        Return DirectCast(sites, clGarviDexSettings.clSites).IndexOfFullSiteName(fullSiteName)
+    End Function
+
+    Private Shared Function CalculateEntryAge(ByVal entry As clStaff.Entry, ByVal atDate As Date) As Integer
+        Return entry.GetAge(atDate)
+    End Function
+
+    Private Shared Sub InvokeCentralisedReadPayGroups(ByVal payGroupBatch As String)
+        _comodSerialise.CentralisedReadPayGroups(payGroupBatch)
+    End Sub
 End Class
 End Namespace

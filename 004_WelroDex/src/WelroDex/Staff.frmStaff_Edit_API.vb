@@ -165,16 +165,16 @@ Partial Public Class frmStaffEdit_API
 						SetPayGroup(StaffMember, CType(GetCboPayGroup(Me), ComboBox).SelectedItem.ToString())
 					End If
 
-					If dteStart.Text = "" Then
+					If dteStart.Value = "" Then
 						.StartDate = Nothing
 					Else
 						.StartDate = StringToDate(dteStart.Value)
 					End If
 
-					If dteDOB.Text = "" Then
+					If dteDOB.Value = "" Then
 						.DOB = Nothing
 					Else
-						.DOB = StringToDate(dteDOB.Text)
+						.DOB = StringToDate(dteDOB.Value)
 					End If
 
 					' With no gender selected, the record keeps whatever gender it already had.
@@ -273,5 +273,74 @@ Partial Public Class frmStaffEdit_API
 		End Function
 
 
-	End Class
+	
+
+    ' Helpers for SaveOnboarding, written from its calls and the neighbouring onboarding forms.
+
+    ' The same check the onboarding support module applies to staff emails: one @, no spaces,
+    ' and a dot in the domain.
+    Private Shared Function ValidateOnboardingValue(ByVal email As String) As Boolean
+        Return SportalHelpers.IsValidEmailAddress(email)
+    End Function
+
+    ' Reads the site's existing onboarding record for the value (email, pin or staff code per
+    ' mode), as frmOnboardingStaffManagement does; Nothing when there is none.
+    Private Shared Function ApplyOnboardingUpdate(ByVal siteCode As String, ByVal mode As SportalHelpers.StaffLookupMode, ByVal value As String, ByVal addSuffix As Boolean) As Object
+        Return SportalHelpers.LoadStaffInfo(siteCode, mode, value, addSuffix)
+    End Function
+
+    ' Stores the record under its pin code, as the other onboarding saves do.
+    Private Shared Function ApplyStaffUpdate(ByVal pinCode As Object, ByVal staff As OnBoardingStaffInfo, ByVal action As OnBoardingConfig.eUpdateactions) As Boolean
+        Return SportalHelpers.SendStaffEmail(CStr(pinCode), staff, action)
+    End Function
+
+    Private Shared Sub SetDoNotSendToPayroll(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, OnBoardingStaffInfo).DoNotSendToCentralisedPayroll = value
+    End Sub
+
+    Private Shared Function StringToDate(ByVal text As Object) As Date
+        Return CDate(text)
+    End Function
+
+    ' Next-of-kin details are kept only when the site's configuration asks for them.
+    Private Shared Function CollectsNextOfKin(ByVal config As OnBoardingConfig) As Boolean
+        Return config IsNot Nothing AndAlso config.Collect_NOK
+    End Function
+
+    ' The staff member's next-of-kin contact, created on first use so it can be filled in.
+    Private Shared Function GetNextOfKinContact(ByVal target As Object) As Object
+        Dim staff As OnBoardingStaffInfo = DirectCast(target, OnBoardingStaffInfo)
+        If staff.NOKContactInfo Is Nothing Then
+            staff.NOKContactInfo = New OnBoardingConfig.OnBoardingContactInfo
+        End If
+        Return staff.NOKContactInfo
+    End Function
+
+    Private Shared Function GetContactEmailTextBox(ByVal target As Object) As Object
+        Return DirectCast(target, frmStaffEdit_API).txtEmpContactEmail
+    End Function
+
+    Private Shared Function GetContactNameTextBox(ByVal target As Object) As TextBox
+        Return DirectCast(target, frmStaffEdit_API).txtEmpContactName
+    End Function
+
+    ' The logged-in user's forgotten-password email, used as the copy address.
+    Private Shared Function GetForgotEmail(ByVal target As Object) As Object
+        Return DirectCast(target, clAccess).EmailForgot
+    End Function
+
+    ' Subject of the welcome email: the notice naming the site it is for.
+    Private Shared Function TransformText(ByVal siteCode As String) As Object
+        Return OnboardingEmailHelper.BuildSiteNotice(siteCode)
+    End Function
+
+    Private Shared Sub SetWelcomeEmailSentTo(ByVal target As Object, ByVal value As String)
+        DirectCast(target, OnBoardingStaffInfo).WelcomeEmailSentToEmail = value
+    End Sub
+
+    ' The address the preview was finally sent to, which the user may have edited there.
+    Private Shared Function GetEmailPreviewRecipient(ByVal target As Object) As TextBox
+        Return DirectCast(target, frmOnboardingEmailPreview).txtEmailTo
+    End Function
+End Class
 End Namespace

@@ -383,7 +383,7 @@ Public Class Surveys
         Dim u As New Utils
         Dim retval As New List(Of Survey)
         Dim s As String = sql.sap_readActiveSurveys
-        s &= sql.andClause & u.Squote(u.EscapeSql(SiteCode))
+        s &= sql.andClause & sql.fld_SiteCode & " = " & u.Squote(u.EscapeSql(SiteCode))
         s &= " and " & u.Squote(Now.ToString(sql.sqlDateTimeFormat)) & " between " & sql.sqlStartDate & " and " & sql.sqlEndDate
         s &= " and " & u.Squote(Now.ToString(sql.sqlDateTimeFormat)) & " <= " & sql.sqlEndDate & sql.orderByStartDateAsc
         Dim dt As DataTable = Nothing
@@ -445,7 +445,7 @@ Public Class Surveys
         Dim u As New Utils
         Dim retval As New List(Of Survey)
         Dim s As String = sql.sap_readActiveSurveys
-        s &= sql.andClause & u.Squote(u.EscapeSql(Sitecode))
+        s &= sql.andClause & sql.fld_SiteCode & " = " & u.Squote(u.EscapeSql(Sitecode))
         s &= " and " & u.Squote(Now.ToString(sql.sqlDateTimeFormat)) & " between " & sql.sqlStartDate & " and " & sql.sqlEndDate
         s &= " and " & u.Squote(Now.ToString(sql.sqlDateTimeFormat)) & " <= " & sql.sqlEndDate
         s &= sql.andClause & sql.fld_SurveyId & " not in (select c." & sql.fld_SurveyId
@@ -500,7 +500,7 @@ Public Class Surveys
     ''' </summary>
     Public Function Read(Status As eSurveyStatus) As Boolean
         Dim s As String = StringTable.StringTable.GetMessageText(601492)
-        s &= sql.andClause & u.Squote(u.EscapeSql(SiteCode))
+        s &= sql.andClause & sql.fld_SiteCode & " = " & u.Squote(u.EscapeSql(SiteCode))
         Select Case Status
             Case eSurveyStatus.Active
                 s &= " and " & u.Squote(Now.ToString(sql.sqlDateTimeFormat))
@@ -630,5 +630,50 @@ Public Class Surveys
     Friend Shared Function Run_DramerexSqlCmd(ByVal SqlT As String) As String
         Return Global.WelroDex.SportalRestAPI.restModSportal.Run_SportalSqlCmd(SqlT)
     End Function
+
+    ''' <summary>
+    ''' Table, column and clause texts for the survey queries above. Surveys are kept in the Sportal
+    ''' database beside ivw_survey_answers (see SurveyAnswers), in the same column style. Dates go
+    ''' in the format SurveyAnswers writes, and flags as the "True"/"False" text the loaders test for.
+    ''' </summary>
+    Private NotInheritable Class sql
+        Private Sub New()
+        End Sub
+
+        Friend Const tbl_Surveys As String = "ivw_surveys"
+        Friend Const tbl_StaffSurveyAnswers As String = "ivw_survey_answers"
+
+        Friend Const fld_SiteCode As String = "Site_Code"
+        Friend Const fld_StaffCode As String = "Staff_Code"
+        Friend Const fld_SurveyId As String = "Survey_ID"
+        Friend Const fld_SurveyName As String = "Survey_Name"
+        Friend Const fld_SurveyStartDate As String = "Start_Date"
+        Friend Const fld_SurveyEndDate As String = "End_Date"
+        Friend Const fld_SurveyMandatory As String = "Mandatory"
+        Friend Const fld_SurveyAnonymous As String = "Anonymous"
+        Friend Const fld_SurveyQuestions As String = "Questions"
+        Friend Const fld_WhenChanged As String = "When_Changed"
+        Friend Const fld_WhoChanged As String = "Who_Changed"
+        Friend Const fld_Survey_WhenToShow As String = "When_To_Show"
+        Friend Const fld_Survey_ShowPromptForFirstOrLast As String = "Show_Prompt_For_First_Or_Last"
+
+        ' Used as bare column names in "<now> between Start_Date and End_Date".
+        Friend Const sqlStartDate As String = fld_SurveyStartDate
+        Friend Const sqlEndDate As String = fld_SurveyEndDate
+        Friend Const sqlDateTimeFormat As String = "yyyy-MM-dd HH:mm:ss"
+
+        Friend Const whereClause As String = " Where "
+        Friend Const andClause As String = " and "
+        Friend Const orderByStartDateAsc As String = " Order By " & fld_SurveyStartDate & " Asc"
+
+        ' Every survey row; the callers add the site and date conditions with andClause.
+        Friend Const sap_readActiveSurveys As String = "Select * From " & tbl_Surveys & " Where 1 = 1"
+
+        ' Survey.Action as set by frmSurveySettings: "N" new, "D" delete, "" unchanged.
+        Friend Const ActionDelete As String = "D"
+
+        Friend Const boolTrue As String = "True"
+        Friend Const boolFalse As String = "False"
+    End Class
 End Class
 End Namespace

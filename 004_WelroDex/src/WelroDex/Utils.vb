@@ -214,5 +214,35 @@ Partial Public Class Utils
     Friend Shared Function GetStringById(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
+
+    ' HTML entities TextStringToHTML writes and HTMLToText reads back.
+    Private Const HTML_ampersand As String = "&amp;"
+    Private Const HTML_dollar As String = "&#36;"
+    Private Const HTML_spaceGreaterthanLessthanspace As String = " &lt;&gt; "
+    ' The line break TextStringToHTML writes for a new line.
+    Private Const HTML_space As String = "<br/>"
+
+    ''' <summary>The query run on the caller's own connection.</summary>
+    Public Function GetDataSet(ByVal ParentForm As Form, ByVal Sql As String, ByVal con As System.Data.SqlClient.SqlConnection) As DataSet
+        Return GetDataSet(ParentForm, Sql, con, False)
+    End Function
+
+    ''' <summary>
+    ''' The list index of a bound combo's entry: by its shown text, else by the row's second
+    ''' column (the code column SetComb looks up); -1 when there is none.
+    ''' </summary>
+    Private Shared Function FindComboItemIndex(ByVal combo As ComboBox, ByVal itemCode As String) As Integer
+        Dim index As Integer = combo.FindStringExact(itemCode)
+        If index <> -1 Then Return index
+        For i As Integer = 0 To combo.Items.Count - 1
+            Dim row As DataRowView = TryCast(combo.Items(i), DataRowView)
+            If row IsNot Nothing AndAlso row.Row.Table.Columns.Count > 1 AndAlso CStr(row(1).ToString()) = itemCode Then Return i
+        Next
+        Return -1
+    End Function
+
+    Private Shared Sub MsgBoxC1(ByVal owner As Form, ByVal message As String, ByVal title As String)
+        MessageDialogs.MessageBoxCompat.ShowMessage(owner, message, MsgBoxStyle.OkOnly, title)
+    End Sub
 End Class
 End Namespace

@@ -481,5 +481,27 @@ Partial Public Module _comodMain
     Private Sub SortSplits3(ByVal splits As clRoster.clSplits)
         splits.SortSplits()
     End Sub
+
+    ''' <summary>
+    ''' The start-time partner of WithinMidnightEnd: True when a split start falls in the part of
+    ''' the business hours that runs past midnight, so it belongs to the following day. With
+    ''' NextDay set, a time on or before today is read as the following day's.
+    ''' </summary>
+    Public Function WithinMidnightStart(ByVal Time As Date, ByVal NextDay As Boolean) As Boolean
+        Dim CheckTime As Date = Time
+        Dim NextMidnight As Date = Now.Date.AddDays(1)
+
+        If NextDay Then
+            If CheckTime.Date <= Now.Date Then CheckTime = CheckTime.AddDays(1)
+        End If
+
+        If CheckTime.Date <= Now.Date Then Return False
+        ' A start at or after the business-hours end is not an overnight start.
+        If DateDiff(DateInterval.Minute,
+                    CheckTime,
+                    _comodFiles.GarviDex.BusinessHours.Span.EndTime.ToDate(Now, False)) <= 0 Then Return False
+
+        Return CheckTime >= NextMidnight
+    End Function
 End Module
 End Namespace

@@ -22,7 +22,7 @@ Partial Public Module _comodSerialise
             _comodFiles.Avail = WelroDex.AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.ConvertToclAvailabilityForPrinting(lst)
         Else
             'For every object read (i.e. for every staff member), do this step:
-            For iStaff As Integer = 0 To Avail.Length - 1
+            For iStaff As Integer = 0 To Avail.Count - 1
                 'READ THE DAY OF THE WEEK WHERE CYCLE BEGINS
                 If Avail(iStaff).StartingWeekDayIndex = -1 Then _
                     Avail(iStaff).StartingWeekDayIndex = GarviDex.StartingWeekDayIndex
@@ -152,7 +152,7 @@ Partial Public Module _comodSerialise
             ' This only runs when the read was widened to the previous day. That day is passed
             ' back to the caller and taken out of Days, so the roster holds only the requested
             ' period.
-            inoutLastDayOfPrevRoster = outRosterToChangev2_0.Day(StartDate.AddDays(-1))
+            inoutLastDayOfPrevRoster = outRosterToChangev2_0.Days(StartDate.AddDays(-1))
             outRosterToChangev2_0.Days.Items.Remove(StartDate.AddDays(-1))
         End If
 
@@ -160,7 +160,7 @@ Partial Public Module _comodSerialise
         If inoutFirstDayOfNextRoster Is Nothing Then
             ' Offset 14 or 7 is the day after EndDate, the same date as NextStartDate when it was
             ' widened.
-            inoutFirstDayOfNextRoster = outRosterToChangev2_0.Day(StartDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)))
+            inoutFirstDayOfNextRoster = outRosterToChangev2_0.Days(StartDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)))
             outRosterToChangev2_0.Days.Items.Remove(StartDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)))
         End If
 

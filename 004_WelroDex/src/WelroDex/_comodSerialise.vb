@@ -278,5 +278,106 @@ Partial Public Module _comodSerialise
     Friend Function IsRosterFinalised(ByVal target As Object) As Boolean
         Return DirectCast(target, ObsaTo.Core.RosterDetail).Finalised
     End Function
+
+    ''' <summary>The local location options converted to the program's older LocOpts form.</summary>
+    Private Function ConvertLocationOptionsToOldFormat(ByVal locationOptions As ObsaTo.Core.LocationOptions, ByVal loginSettings As ObsaTo.Core.LoginSettings) As clLocOpts
+        Return LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(locationOptions, loginSettings)
+    End Function
+
+    ''' <summary>Writes the location options to this machine's options file.</summary>
+    Private Function WriteFormLocation(ByVal form As Form, ByVal locationOptions As ObsaTo.Core.LocationOptions) As Boolean
+        Return Licensing.LocationOptionsFile.Write(form, locationOptions)
+    End Function
+
+    ''' <summary>A colour turned to its pastel (desaturated) version.</summary>
+    Private Function NormaliseColour(ByVal colour As Color) As Color
+        Return ColorImaging.UiHelpers.DesaturateColor(colour)
+    End Function
+
+    Private Function ConvertLeaveForPrinting(ByVal leave As ObsaTo.Core.LeaveList) As clLeave
+        Return LeaveUtilsv2_0.modAPILeavev2_0.ConvertToclLeaveForPrinting(leave)
+    End Function
+
+    Private Function fIndexOf(ByVal sites As clGarviDexSettings.clSites, ByVal siteName As String) As Integer
+        Return sites.IndexOf(siteName)
+    End Function
+
+    Private Function GetStackTraceText() As Object
+        Return Environment.StackTrace
+    End Function
+
+    Private Function DateToString(ByVal value As Date) As Object
+        Return value.ToString("yyyy-MM-dd")
+    End Function
+
+    ''' <summary>The timesheet's day on the date.</summary>
+    Private Function GetTimesheetForDate(ByVal timesheet As ObsaTo.Core.Timesheet, ByVal onDate As Date) As Object
+        Return timesheet.Days(onDate)
+    End Function
+
+    ''' <summary>The pattern the server's message matches when the site has no settings yet.</summary>
+    Private Const _KEY_NoExist As String = "*not exist*"
+
+    Private Function GetTimesheetPath(ByVal paths As clPaths, ByVal host As String, ByVal siteName As String) As String
+        Return paths.Timesheet(host, siteName)
+    End Function
+
+    Private Function HasPaidSplit(ByVal row As clSubmitted.clRow) As Boolean
+        Return row.HasAtLeastOnePaidSplit()
+    End Function
+
+    Private Function SubmittedRowCount(ByVal rows As Object) As Integer
+        Return DirectCast(rows, System.Collections.ICollection).Count
+    End Function
+
+    Private Function StringListCount(ByVal list As Object) As Integer
+        Return DirectCast(list, System.Collections.ICollection).Count
+    End Function
+
+    ''' <summary>Loads the pay groups of the batch into Groups.</summary>
+    Private Sub ReadPayGroups(ByVal payGroupBatch As String)
+        CentralisedReadPayGroups(payGroupBatch)
+    End Sub
+
+    Private Function ConvertFromLegacyPayGroup(ByVal payGroup As clGroups.clPayGroup) As Object
+        Return PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(payGroup)
+    End Function
+
+    Private Function ShiftListCount(ByVal shifts As Object) As Integer
+        Return DirectCast(shifts, System.Collections.ICollection).Count
+    End Function
+
+    Private Sub RemoveShiftAt(ByVal shifts As Object, ByVal index As Integer)
+        DirectCast(shifts, System.Collections.IList).RemoveAt(index)
+    End Sub
+
+    Private Sub RunStartupReset()
+        _comodMain.InvokeStartupRoutine()
+    End Sub
+
+    Private Sub RemoveAllowanceAt(ByVal allowances As clSiteSettings.clAllowances, ByVal index As Integer)
+        allowances.RemoveAt(index)
+    End Sub
+
+    Private Sub ClearDepartments(ByVal departments As clGarviDexSettings.clDepartments)
+        departments.Clear()
+    End Sub
+
+    Private Sub AddDepartment(ByVal departments As clDepartments, ByVal name As String, ByVal payrollCode As String, ByVal parallelPayrollCode As String, ByVal gpsX As String, ByVal gpsY As String, ByVal ratio As Integer, ByVal maxHours As Single)
+        departments.Add(name, payrollCode, parallelPayrollCode, gpsX, gpsY, ratio, maxHours)
+    End Sub
+
+    Private Function APIStaffToClStaff(ByVal staffList As ObsaTo.Core.StaffList) As clStaff
+        Return StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(staffList)
+    End Function
+
+    ''' <summary>Drops the staff terminated more than a year ago from the converted list.</summary>
+    Private Sub ProcessStaff(ByVal staff As clStaff)
+        staff.RemoveNonPayrollAndExpiredStaff()
+    End Sub
+
+    Private Function APIStaffWithStaffExt(ByVal siteName As String, ByVal staffList As ObsaTo.Core.StaffList) As clStaffExt
+        Return RosterRules2.StaffRosterHelpers.BuildStaffExt(siteName, staffList)
+    End Function
 End Module
 End Namespace

@@ -7,6 +7,13 @@ Public Class clBatches
         Public Batch As String
         Public Groups As clGroups
     End Class
+    ''' <summary>The pay groups of a batch by its name (the current groups when none matches).</summary>
+    Default Public Overloads ReadOnly Property Item(ByVal BatchName As String) As clGroups
+        Get
+            Return GetPayGroup(BatchName)
+        End Get
+    End Property
+
     Public Function GetPayGroup(ByVal BatchName As String) As clGroups
         Dim PayGroup As clGroups
         Dim x As Integer

@@ -41,7 +41,67 @@ Namespace WelroDex
     Public ManualClockLineColor As Integer
 
     Public NewLookAltBackColor As Integer
+
+    ''' <summary>
+    ''' The even-row partner of NewLookAltBackColor: rows not shaded stay white.
+    ''' </summary>
+    Public ReadOnly Property NewLookBackColor As Integer
+      Get
+        Return Color.White.ToArgb
+      End Get
+    End Property
+
+    ''' <summary>
+    ''' The main (panel) colour shaded by Level steps towards contrast, opaque so it can back a
+    ''' button: darker on the light theme, lighter on the dark one. 60 gives the shade used for
+    ''' alternate qualification rows.
+    ''' </summary>
+    Public Function GetmainColourInRGB(ByVal Level As Integer) As Color
+      Dim main As Color = NewLook.Colours.modNewLookColours.REBRAND_BG
+      Dim shift As Integer = If(main.GetBrightness() > 0.5F, -Level, Level)
+      Return Color.FromArgb(255, Math.Max(0, Math.Min(255, main.R + shift)), Math.Max(0, Math.Min(255, main.G + shift)), Math.Max(0, Math.Min(255, main.B + shift)))
+    End Function
   End Class
+
+  ''' <summary>
+  ''' Colours of a side panel of the branded layout; the main colour follows the brand's
+  ''' background, so it changes with dark mode.
+  ''' </summary>
+  Public Class clsPanelColours
+    Public ReadOnly Property mainColour As Color
+      Get
+        Return NewLook.Colours.modNewLookColours.REBRAND_BG
+      End Get
+    End Property
+  End Class
+
+  ''' <summary>The right-hand (staff list) panel of the roster.</summary>
+  Public ReadOnly Property Right As clsPanelColours
+    Get
+      Return New clsPanelColours
+    End Get
+  End Property
+
+  ''' <summary>Dark-mode background of alternate roster rows.</summary>
+  Public ReadOnly Property BACK_COLOUR As Color
+    Get
+      Return NewLook.Colours.modNewLookColours.REBRAND_ALT_ROW
+    End Get
+  End Property
+
+  ''' <summary>Dark-mode colour of the roster's grid lines.</summary>
+  Public ReadOnly Property FORE_COLOUR As Color
+    Get
+      Return NewLook.Colours.modNewLookColours.GRID_LINE
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' Colour the roster by cost: costing then runs even with the cost-per-shift box off. Not part
+  ''' of the stored colour settings, so it starts off each session.
+  ''' </summary>
+  <NonSerialized()> Public ShowCost As Boolean
+
 
   ''' <summary>
   ''' Colours are kept as ARGB integers from Color.ToArgb. A value of 0 is read by the department

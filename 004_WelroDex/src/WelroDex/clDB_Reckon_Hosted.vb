@@ -94,5 +94,28 @@ Partial Public Class clDB_Reckon_Hosted : Implements PayrollExporter.IAppInfo
     Friend Shared Function GetEntityListId(ByVal target As Object) As Object
         Return DirectCast(target, EntityRef).ListID
     End Function
+
+    ' Helpers for the Reckon Hosted exchange.
+
+    Private Const gcON_RECKON_HOSTED As String = "Reckon Hosted"
+
+    ''' <summary>Takes the company file and the payroll sign-in held in the mappings for the requests that follow.</summary>
+    Private Shared Sub SaveMappings(ByVal companyFile As String, ByVal mappings As clGlobalSettings.MyobSettings)
+        Payroll.Integration.ReckonApiBridge.LoadPayrollCredentials(companyFile, mappings)
+    End Sub
+
+    ''' <summary>The employee whose record ID is the Reckon list ID, or -1.</summary>
+    Private Shared Function FindEmployeeIndex(ByVal staff As clDBEmpInfo, ByVal listId As Object) As Integer
+        Return staff.IndexOf(CStr(listId))
+    End Function
+
+    Private Shared Function GetPayrollItemWageRefName(ByVal wageRef As PayrollItemWageRef) As String
+        If wageRef Is Nothing Then Return ""
+        Return wageRef.FullName
+    End Function
+
+    Private Shared Sub AddTimeSheetEntry(ByVal timesheet As clDBTSInfo, ByVal lastName As String, ByVal firstName As String, ByVal payrollCategory As String, ByVal units As Single)
+        timesheet.Add(lastName, firstName, payrollCategory, units)
+    End Sub
 End Class
 End Namespace

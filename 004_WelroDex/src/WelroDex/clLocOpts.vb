@@ -10,6 +10,8 @@ Public Class clLocOpts
     Public LastInsertIntoShiftMinutes As Integer
     Public LastUsername As String
     Public ShowSurnameLast As Boolean = True
+    ''' <summary>Whether the roster shows the staff-per-hour row, whose label then follows the ratio box.</summary>
+    Public ShowStaffPerHour As Boolean = True
     Public SortTimesheetsbyFirst As Boolean = False
     ''' <summary>
     ''' Every new options object starts with all four margins at 0.5. clPrinting has no public

@@ -516,6 +516,19 @@ Namespace WelroDex
         Next
         Return 0
     End Function
+    <NonSerialized()> Private _costingSubmitted As Dictionary(Of String, Single)
+
+    ''' <summary>
+    ''' The maximum budget entered for each day on the budget view, keyed by the day column's
+    ''' heading. Kept with the roster while it is open; not stored with it.
+    ''' </summary>
+    Public ReadOnly Property CostingSubmitted As Dictionary(Of String, Single)
+        Get
+            If _costingSubmitted Is Nothing Then _costingSubmitted = New Dictionary(Of String, Single)
+            Return _costingSubmitted
+        End Get
+    End Property
+
     <Serializable()> Public Class clDay
         Public Rows As clRows
         Public rawProjSales As List(Of clSales)

@@ -54,6 +54,22 @@ Public Class clSales
 
 
 
+    ''' <summary>Whether the POS type's sales come split by department (SupportsSalesByDeptartment).</summary>
+    Default Public ReadOnly Property HasSalesByDepartment(ForWhatInterface As WelroDex.modEnums.enmSalesType) As Boolean
+        Get
+            Return SupportsSalesByDeptartment(ForWhatInterface)
+        End Get
+    End Property
+
+    Public Function HasSalesOfType(ForWhatInterface As WelroDex.modEnums.enmSalesType) As Boolean
+        Return SupportsSalesByDeptartment(ForWhatInterface)
+    End Function
+
+    ''' <summary>The day's sales figures from the POS type (LoadSales).</summary>
+    Public Function LoadSalesForDay(ForWhatInterface As WelroDex.modEnums.enmSalesType, currentDate As Date, daysIndex As Integer) As Double()
+        Return LoadSales(ForWhatInterface, currentDate, daysIndex)
+    End Function
+
     ''' <summary>
     ''' Except for Nothing results, the array has daysIndex + 1 entries, and index 0 is currentDate.
     ''' </summary>

@@ -148,7 +148,7 @@ Partial Public Class clsGenericAccrImport
             Dim Surname As String
             Dim Extid As String
             Dim StaffCode As String
-            Dim DupeProofStaffMember As ObsaTo.clStaff.Entry
+            Dim DupeProofStaffMember As clStaff.Entry
             Dim FirstnameSpacedSurname As String
             Dim SurnameSpacedFirstname As String
 

@@ -68,7 +68,7 @@ Partial Public Class clsGenericAccrImport
                 End If
 
                 ' Payroll-site matching is only tried when the import site is a configured site.
-                If GarviDexSettings.Sites.GetIndexFromCode(SiteCodeForImport) >= 0 Then
+                If GarviDexSettings.Sites.IndexOf(SiteCodeForImport) >= 0 Then
                     ' Sites(0) is read as the main site, so each matching entry needs at least one
                     ' site.
                     site = StaffList(idx).Sites(0)
@@ -77,7 +77,7 @@ Partial Public Class clsGenericAccrImport
                         Exit For
                     End If
 
-                    siteidx = GarviDexSettings.Sites.GetIndexFromCode(site)
+                    siteidx = GarviDexSettings.Sites.IndexOf(site)
                     If siteidx >= 0 Then
                         ' An empty SeparatePayrollForMainSite never matches.
                         If GarviDexSettings.Sites(siteidx).SeparatePayrollForMainSite <> "" Then

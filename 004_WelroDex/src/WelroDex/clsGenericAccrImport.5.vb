@@ -135,7 +135,7 @@ Partial Public Class clsGenericAccrImport
           ' One site can have several store mappings, and each adds a key of MeridianLocation, a
           ' separator and Prefix. If no mapping matches SiteCodeForImport, the list stays empty
           ' and every row is skipped below.
-          For xStore = 0 To mGlobalSettings.StoreMapping.Length - 1
+          For xStore = 0 To mGlobalSettings.StoreMapping.Count - 1
             If mGlobalSettings.StoreMapping(xStore).SiteName = SiteCodeForImport Then
               LocationKey = ""
               LocationKey = mGlobalSettings.StoreMapping(xStore).MeridianLocation

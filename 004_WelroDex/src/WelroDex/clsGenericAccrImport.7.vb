@@ -85,7 +85,7 @@ Namespace WelroDex
             Do While curRow <= alTagOccur.Count - 2
                 For curCol = 0 To alTagOccur(curRow).Count - 1
                     If AreCellsFilled(alTagOccur, curRow, curCol) Then
-                        If IsGridCellMatch(alTagOccur, curRow + 1, curCol) Then
+                        If IsContinuationRow(alTagOccur, curRow + 1, curCol) Then
                             For nextCol = curCol + 1 To alTagOccur(curRow + 1).Count - 1
                                 alTagOccur(curRow)(nextCol) = alTagOccur(curRow + 1)(nextCol)
                             Next

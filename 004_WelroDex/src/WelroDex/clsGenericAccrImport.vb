@@ -144,5 +144,74 @@ Partial Public Class clsGenericAccrImport
     Friend Shared Function ConcatTextArray(ByVal values As Object) As Object
         Return Global.WelroDex.frmSMSSend.ConcatStringArray(values)
     End Function
+
+    ''' <summary>
+    ''' The matching criteria of the layout designer. Each criterion's labels carry a name prefix
+    ''' set when the designer lays them out (frmAccrualImportLayout): key fields, column
+    ''' positions and accrual codes.
+    ''' </summary>
+    Private NotInheritable Class clsMatchingCriteria
+        Private Sub New()
+        End Sub
+
+        Public Enum CriteriaIDs
+            KeyField
+            ColumNumber
+            AccrualCode
+        End Enum
+
+        Public Shared Function GetComboBoxNames(ByVal criterion As CriteriaIDs) As String
+            Select Case criterion
+                Case CriteriaIDs.KeyField
+                    Return StringTable.StringTable.GetMessageText(313458)
+                Case CriteriaIDs.ColumNumber
+                    Return StringTable.StringTable.GetMessageText(313480)
+                Case Else
+                    Return StringTable.StringTable.GetMessageText(313438)
+            End Select
+        End Function
+    End Class
+
+    Friend Shared Sub LoadXmlFile(ByVal document As Object, ByVal fileName As Object)
+        DirectCast(document, Xml.XmlDocument).Load(CStr(fileName))
+    End Sub
+
+    ''' <summary>Mid(text, start, length): start is 1-based.</summary>
+    Friend Shared Function SubstringRange(ByVal text As Object, ByVal start As Integer, ByVal length As Integer) As Object
+        Return Mid(CStr(text), start, length)
+    End Function
+
+    Friend Shared Function ConcatTwoTexts(ByVal first As Object, ByVal second As Object) As Object
+        Return CStr(first) & CStr(second)
+    End Function
+
+    Friend Shared Function ConcatFourTexts(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+        Return CStr(first) & CStr(second) & CStr(third) & CStr(fourth)
+    End Function
+
+    Friend Shared Function GetXmlNamedItem(ByVal attributes As Object, ByVal name As Object) As Object
+        Return DirectCast(attributes, Xml.XmlAttributeCollection).GetNamedItem(CStr(name))
+    End Function
+
+    ''' <summary>The value in double quotes, as the CSV's other text fields are written.</summary>
+    Friend Shared Function QuoteText(ByVal helper As Utils, ByVal value As Object) As Object
+        Return helper.Dquote(CStr(value))
+    End Function
+
+    ''' <summary>
+    ''' A cell's number once control characters are stripped, read in the current culture (so
+    ''' "1,234.50" is 1234.5); text that is no number is read as far as it goes, as Val does.
+    ''' </summary>
+    Friend Shared Function ConvertToDouble(ByVal sanitizer As Utils, ByVal text As String) As Double
+        Dim clean As String = sanitizer.StripCtlChars(text)
+        Dim value As Double
+        If Double.TryParse(clean, value) Then Return value
+        Return Val(clean)
+    End Function
+
+    ''' <summary>True when the cell holds a value.</summary>
+    Friend Shared Function HasCellFlag(ByVal rows As Object, ByVal row As Integer, ByVal col As Integer) As Boolean
+        Return CStr(rows(row)(col)) <> ""
+    End Function
 End Class
 End Namespace

@@ -225,7 +225,7 @@ Partial Public Class clsSiteFiles
         End If
 
         'get information about pay groups
-        newTS.PayGroups = v0Submitted.PayGroups 'uses same basic classes...
+        newTS.PayGroups = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(v0Submitted.PayGroups) 'uses same basic classes...
         newTS.CustomisedAward = v0Submitted.CustomisedAward
         newTS.SoftwareVersion = v0Submitted.SoftwareVersion
 

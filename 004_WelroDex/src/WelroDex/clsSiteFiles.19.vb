@@ -136,7 +136,7 @@ Partial Public Class clsSiteFiles
                             split.EndShiftType = CType(v0_split.EndShiftType, ObsaTo.Core.ShiftEndType)
                             ' A non-standard row end type replaces only the last split's own end
                             ' type. Earlier splits keep theirs.
-                            If (row.EndOfShiftType <> ShiftEndType.Standard AndAlso split_index = row.Splits.Count - 1) Then
+                            If (row.EndOfShiftType <> modEnums.enmSplitEnds.NORMAL AndAlso split_index = row.Splits.Count - 1) Then
                                 split.EndShiftType = CType(row.EndOfShiftType, ObsaTo.Core.ShiftEndType)
                             End If
                             shift.Splits.Add(split)

@@ -44,7 +44,7 @@ Partial Public Class clsSiteFiles
         If Not GarviDexConfig Is Nothing Then
             _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(GarviDexConfig)
         End If
-        If Not GlobalSettOrigState Is Nothing Then _comodFiles.GlobalSettings = _comodMain.Clone(Of clGlobalSettings)(GlobalSettOrigState)
+        If Not GlobalSettingsConfig Is Nothing Then _comodFiles.GlobalSettings = _comodMain.Clone(Of clGlobalSettings)(GlobalSettingsConfig)
         If Not SiteConfig Is Nothing Then _comodFiles.SiteSettings = _comodMain.Clone(Of clSiteSettings)(SiteConfig)
         If Not AccessConfig Is Nothing Then _comodFiles.Access = _comodMain.Clone(AccessConfig)
         If Not GroupsConfig Is Nothing Then _comodFiles.Groups = _comodMain.Clone(Of clGroups)(GroupsConfig)
@@ -52,7 +52,7 @@ Partial Public Class clsSiteFiles
         If Not PublicHolidaysConfig Is Nothing Then
             _comodFiles.PubHols = _comodMain.Clone(Of clPubHols)(PublicHolidaysConfig)
         End If
-        If Not BatchesOrigState Is Nothing Then _comodFiles.Batches = _comodMain.Clone(Of clBatches)(BatchesOrigState)
+        If Not BatchesConfig Is Nothing Then _comodFiles.Batches = _comodMain.Clone(Of clBatches)(BatchesConfig)
         If Not DepartmentsConfig Is Nothing Then _comodFiles.Depts = _comodMain.Clone(Of clDepartments)(DepartmentsConfig)
         If Not AvailabilityConfig Is Nothing Then _comodFiles.Avail = _comodMain.Clone(Of clAvailability)(AvailabilityConfig)
 
@@ -130,22 +130,22 @@ Partial Public Class clsSiteFiles
 
         ProgressCaption = ""
         GarviDexConfig = Nothing
-        GlobalSettOrigState = Nothing
+        GlobalSettingsConfig = Nothing
         SiteConfig = Nothing
         AccessConfig = Nothing
         GroupsConfig = Nothing
         PublicHolidaysConfig = Nothing
-        BatchesOrigState = Nothing
+        BatchesConfig = Nothing
         StaffConfig = Nothing
         StaffExtConfig = Nothing
         DepartmentsConfig = Nothing
         AvailabilityConfig = Nothing
         PayLevelsConfig = Nothing
         AccrualsConfig = Nothing
-        CustomAwardConfig = Nothing
+        LeaveConfig = Nothing
         CoreGarviDexSettings = Nothing
         GarviDexSettings = Nothing
-        GlobalSettingsV1 = Nothing
+        GlobalSettingsData = Nothing
         SiteSettings2 = Nothing
         AccessV1 = Nothing
         GroupsV1 = Nothing
@@ -153,7 +153,7 @@ Partial Public Class clsSiteFiles
         PayBatchesV1 = Nothing
         DefaultStaff = Nothing
         AllStaff = Nothing
-        StaffV1 = Nothing
+        StaffExtV1 = Nothing
         DepartmentsV1 = Nothing
         AvailabilityV1 = Nothing
         _accruals = Nothing

@@ -5,6 +5,9 @@ Imports ObsaTo.Core
 Namespace WelroDex
 Partial Public Class clsSiteFiles
 
+    ' Repeats ProgressCaption, GarviDexSettings, LeaveCache, ClockTimeEntries, SiteCode,
+    ' ParentForm and BridaToAPIObj of clsSiteFiles.vb, the copies that are built.
+#If False Then
     Dim ProgressCaption As String
 
 
@@ -16,6 +19,7 @@ Partial Public Class clsSiteFiles
 
     Dim ParentForm As System.Windows.Forms.Form
     Public Property BridaToAPIObj As ObsaTo.Core
+#End If
     ''' <summary>
     ''' Loads this site's leave into LeaveCache. When both dates are given, requests outside the
     ''' inclusive range are dropped, and so is any staff member with no requests left.
@@ -91,7 +95,7 @@ Partial Public Class clsSiteFiles
     ''' Fills ClockTimeEntries with one entry per week from the cloud service, or one per local week
     ''' file when the site code check fails.
     ''' </summary>
-    Sub _GetClockTimes_ForSite(DoNotIgnoreMobileClocktimes As Boolean, Optional FromDate As DateTime = #1/1/1900#, Optional ToDate As DateTime = #1/1/1900#)
+    Sub _GetClockTimes_ForSite(Optional DoNotIgnoreMobileClocktimes As Boolean = False, Optional FromDate As DateTime = #1/1/1900#, Optional ToDate As DateTime = #1/1/1900#)
 
 
         Dim Stafflist As StaffList = Site_Stafflist()
@@ -272,6 +276,11 @@ Partial Public Class clsSiteFiles
 
     End Sub
 
+
+    ''' <summary>Orders "date.ext" file names by the date before the dot, oldest first.</summary>
+    Private Shared Function CompareDottedPrefix(ByVal first As String, ByVal second As String) As Integer
+        Return Date.Compare(CDate(first.Split("."c)(0)), CDate(second.Split("."c)(0)))
+    End Function
 
 End Class
 End Namespace

@@ -459,6 +459,39 @@ Partial Public Class clsSiteFiles
     Friend Shared Function GetSiteCount(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of ObsaTo.Core.Site)).Count
     End Function
+
+    Friend Shared Function ToObjectValue(ByVal value As Object) As Object
+        Return value
+    End Function
+
+    ''' <summary>The whole hours in a number of minutes since midnight (1500 gives 25).</summary>
+    Friend Shared Function MinsToTime(ByVal minutes As Integer) As Integer
+        Return minutes \ 60
+    End Function
+
+    Friend Shared Function GetFirstDayOfClockTimes(ByVal clockTimes As ObsaTo.Core.ClockTimes) As Date
+        Return clockTimes.StartDate
+    End Function
+
+    Friend Shared Function GetFirstDayOfTimesheet(ByVal timesheet As ObsaTo.Core.Timesheet) As Date
+        Return timesheet.StartDate
+    End Function
+
+    Friend Shared Function GetFirstDayOfRoster(ByVal roster As ObsaTo.Core.Roster) As Date
+        Return roster.StartDate
+    End Function
+
+    Friend Shared Function GetIndex_ByStaffCode(ByVal staffList As ObsaTo.Core.StaffList, ByVal staffCode As String, ByVal includeTerminated As Boolean) As Integer
+        Return StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(staffList, staffCode, includeTerminated)
+    End Function
+
+    Friend Shared Function CompareTimesheetSplitStarts(ByVal first As ObsaTo.Core.Timesheet.Split, ByVal second As ObsaTo.Core.Timesheet.Split) As Integer
+        Return Date.Compare(first.StartTime, second.StartTime)
+    End Function
+
+    Friend Shared Function GetAccessSiteCount(ByVal sites As Object) As Integer
+        Return DirectCast(sites, System.Collections.ICollection).Count
+    End Function
 End Class
 
 End Namespace

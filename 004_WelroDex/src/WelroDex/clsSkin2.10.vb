@@ -7,7 +7,7 @@ Partial Public Class clsSkin2
     '' If the form is larger than the screen, it tries using more colums
     Public Sub SkinMenuForm(ByRef item As Form, Optional AlternatePanelColors As Boolean = False, Optional MeEnuStyle As Integer = 0)
 
-        Dim activeColors As Integer = CInt(FormTools.FormHelpers.ReadActiveColors())
+        Dim activeColors As Integer = CInt(Helpers2.SkinModule.ReadActiveColors())
 
         ' With no theme the form is left as it is and none of the layout below runs.
         If GetDefaultColors() = clsSkin2.ethemeColors.NoTheme Then Exit Sub

@@ -39,7 +39,7 @@ Partial Public Class clsSkin2
                 DirectCast(Item, Form).SuspendLayout()
                 ' Window drawing is locked so the many colour changes don't flicker. Passing 0
                 ' near the end releases the lock.
-                FormTools.FormHelpers.LockWindowUpdate(CInt(DirectCast(Item, Form).Handle))
+                Helpers2.SkinModule.LockWindowUpdate(CInt(DirectCast(Item, Form).Handle))
                 ' The location is saved here and written back after the Try block, only when the
                 ' named property read there is True.
                 Existing = DirectCast(Item, Form).Location
@@ -334,7 +334,7 @@ Partial Public Class clsSkin2
                 AddHandler DirectCast(Item, Form).Paint, AddressOf SkinnedForm_Paint
                 RemoveHandler DirectCast(Item, Form).Resize, AddressOf SkinnedForm_Resize
                 AddHandler DirectCast(Item, Form).Resize, AddressOf SkinnedForm_Resize
-                FormTools.FormHelpers.LockWindowUpdate(0)
+                Helpers2.SkinModule.LockWindowUpdate(0)
             End If
         Catch ex As Exception
 

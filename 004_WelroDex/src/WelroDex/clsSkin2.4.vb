@@ -27,7 +27,7 @@ Partial Public Class clsSkin2
 
             ' Width - 1 and Height - 1 keep the right and bottom edges inside the form, where they
             ' can be drawn.
-            PulseEngine.CustomControls.CustomGradientPanelDesigner.DrawBorder(e.Graphics, bs, New Rectangle(0, 0, sender.Width - 1, sender.Height - 1))
+            e.Graphics.DrawRectangle(bs, New Rectangle(0, 0, sender.Width - 1, sender.Height - 1))
 
         Catch ex As Exception
         End Try

@@ -238,6 +238,39 @@ Partial Public Class clsSkin2
     Friend Shared Function GetMemberName(ByVal target As Object) As Object
         Return DirectCast(target, Reflection.MemberInfo).Name
     End Function
+
+    ' Helpers for the skinning code.
+
+    ''' <summary>The colour theme active in this session (NoTheme when none is chosen).</summary>
+    Private Shared Function GetDefaultColors() As ethemeColors
+        Return Helpers2.SkinModule.ReadActiveColors()
+    End Function
+
+    Friend Shared Function GetLeftPanel(ByVal card As Object) As Object
+        Return DirectCast(card, ImageCardControl).lhspanel
+    End Function
+
+    Friend Shared Function GetLeftHeader(ByVal card As Object) As Object
+        Return DirectCast(card, ImageCardControl).lhsHEader
+    End Function
+
+    Friend Shared Function GetRightPanel(ByVal card As Object) As Object
+        Return DirectCast(card, ImageCardControl).rhsPanel
+    End Function
+
+    ''' <summary>Where the pointer is, which is on the screen the menu form is opened from.</summary>
+    Private Shared Function GetHostValue() As Point
+        Return Cursor.Position
+    End Function
+
+    Private Shared Function GetScreen(ByVal location As Point) As Screen
+        Return Screen.FromPoint(location)
+    End Function
+
+    ''' <summary>The pointer shown over a hovered material button (MouseLeave puts back the default).</summary>
+    Private Shared Function GetCurrentState() As Cursor
+        Return Cursors.Hand
+    End Function
 End Class
 
 End Namespace

@@ -91,7 +91,7 @@ Partial Public Class clsSkin2
         ThisForm.FormBorderStyle = FormBorderStyle.None
         ' Repainting of the form is held off during the rebuild and released by
         ' LockWindowUpdate(0) at the end.
-        FormTools.FormHelpers.LockWindowUpdate(ThisForm.Handle.ToInt32())
+        Helpers2.SkinModule.LockWindowUpdate(ThisForm.Handle.ToInt32())
 
         tlist = New List(Of Object)
         brect = Nothing
@@ -207,7 +207,7 @@ Partial Public Class clsSkin2
                     tlist.Add(p_GB)
                     p_gb2 = p_GB
                     p_gb2.Name = StringResources2.StringTable.GetMessageText(29960) & grpCtl.Name
-                    p_gb2.Tag = FormTools.FormHelpers.ReadActiveColors()
+                    p_gb2.Tag = Helpers2.SkinModule.ReadActiveColors()
                     p_gb2.BackColor = bodyBackColor.Value
                     p_gb2.ForeColor = fontcolor.Value
                     p_gb2.Height = pnlY
@@ -404,7 +404,7 @@ Partial Public Class clsSkin2
         ' tlist holds every card created, including ones left out of the flow, and bpanel when one
         ' is found.
         SetPanelColors(tlist, AlternatePanelColors)
-        FormTools.FormHelpers.LockWindowUpdate(0)
+        Helpers2.SkinModule.LockWindowUpdate(0)
     End Sub
 
 End Class

@@ -98,7 +98,7 @@ Namespace WelroDex
             HdrTopRow = -1
             HdrEndRow = -1
 
-            If rdAccrualAcross.Checked Then
+            If rdSdownAcrrualAcross.Checked Then
 
                 For RowIdx = 0 To fGreFileView.Rows.Count - 1
                     RowData = fGreFileView.GetUserData(RowIdx, 0)

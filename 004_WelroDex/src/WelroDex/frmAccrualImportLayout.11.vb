@@ -115,7 +115,7 @@ Partial Public Class frmAccrualImportLayout
                         ' Only labels whose name starts with this prefix count as ID columns.
                         ' Other row 0 labels are skipped.
                         If IDLabel.Name.ToUpper.StartsWith(StringTable.StringTable.GetMessageText(313458).ToUpper) Then
-                            Dim NewIDCol As New ColCodePair(IDHeading, "", IDLabel.Name, IDLabel.Text, col - 1)
+                            Dim NewIDCol As New clsGenericAccrImport.ColCodePair(IDHeading, "", IDLabel.Name, IDLabel.Text, col - 1)
 
                             'how the staff are found
                             If IDLabel.Text = StringTable.StringTable.GetMessageText(25382) Then
@@ -156,13 +156,13 @@ Partial Public Class frmAccrualImportLayout
                         If ThisLbl.Text = StringTable.StringTable.GetMessageText(25906) Then
                             StartLabel = CellData
                             Dim StartValue As String = CStr(fGreFileView(HeaderStartRow, col))
-                            Dim StartPair As New ColCodePair(StartValue, ThisLbl.Text, ThisLbl.Name, ThisLbl.Text, col - 1)
+                            Dim StartPair As New clsGenericAccrImport.ColCodePair(StartValue, ThisLbl.Text, ThisLbl.Name, ThisLbl.Text, col - 1)
                             NewMapping.AccrualInfo.Add(StartPair)
                         End If
                         If ThisLbl.Text = StringTable.StringTable.GetMessageText(25942) Then
                             EndLabel = CellData
                             Dim EndValue As String = CStr(fGreFileView(HeaderStartRow, col))
-                            Dim EndPair As New ColCodePair(EndValue, ThisLbl.Text, ThisLbl.Name, ThisLbl.Text, col - 1)
+                            Dim EndPair As New clsGenericAccrImport.ColCodePair(EndValue, ThisLbl.Text, ThisLbl.Name, ThisLbl.Text, col - 1)
                             NewMapping.AccrualInfo.Add(EndPair)
                         End If
                         ThisLbl = Nothing
@@ -198,13 +198,13 @@ Partial Public Class frmAccrualImportLayout
                                     Next
                                 End If
                                 AccrualHeading = Trim(AccrualHeading)
-                                Dim AccrualPair As New ColCodePair(AccrualHeading, AccrualLabel.Text, AccrualLabel.Name, AccrualLabel.Text, col - 1)
+                                Dim AccrualPair As New clsGenericAccrImport.ColCodePair(AccrualHeading, AccrualLabel.Text, AccrualLabel.Name, AccrualLabel.Text, col - 1)
                                 NewMapping.AccrualInfo.Add(AccrualPair)
                             End If
                             ' A label whose name matches both tests adds two pairs.
                             If AccrualLabel.Name.Contains(StringTable.StringTable.GetMessageText(25254)) Then
                                 Dim CellValue As String = CStr(fGreFileView(row, col))
-                                Dim ValuePair As New ColCodePair(CellValue, AccrualLabel.Text, AccrualLabel.Name, AccrualLabel.Text, col - 1)
+                                Dim ValuePair As New clsGenericAccrImport.ColCodePair(CellValue, AccrualLabel.Text, AccrualLabel.Name, AccrualLabel.Text, col - 1)
                                 NewMapping.AccrualInfo.Add(ValuePair)
                             End If
                             AccrualLabel = Nothing

@@ -12,7 +12,7 @@ Partial Class frmAccrualImportLayout
 
     Private Sub OnImportClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If txtFileName.Text <> "" Then
-            LoadImportFile()
+            ConvertFileToGrid()
         Else
             BuildImportLayout()
         End If
@@ -26,7 +26,7 @@ Partial Class frmAccrualImportLayout
         If txtFileName.Text = "" Then
             BuildImportLayout()
         Else
-            LoadImportFile()
+            ConvertFileToGrid()
         End If
     End Sub
 

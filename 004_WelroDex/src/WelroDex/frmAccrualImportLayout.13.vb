@@ -95,6 +95,19 @@ Partial Public Class frmAccrualImportLayout
         Public Code As String
         Public Name As String
         Public BoundControl As Control
+
+        Public Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' Code is the field's own text; Name groups fields that must be placed together; the
+        ''' control is the label the user drags onto the grid.
+        ''' </summary>
+        Public Sub New(ByVal code As String, ByVal name As String, ByVal boundControl As Control)
+            Me.Code = code
+            Me.Name = name
+            Me.BoundControl = boundControl
+        End Sub
     End Class
 
 #Region "Drag and Drop Support"

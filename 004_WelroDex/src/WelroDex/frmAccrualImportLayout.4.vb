@@ -49,12 +49,12 @@ Partial Public Class frmAccrualImportLayout
         dlgOpenFile.Filter = StringTable.StringTable.GetMessageText(313172)
         If dlgOpenFile.ShowDialog() = DialogResult.OK Then
             txtFileName.Text = dlgOpenFile.FileName
-            Call LoadSelectedFile()
+            Call ConvertFileToGrid()
         End If
 
     End Sub
 
-    Private Sub StyleLayoutCell(ByVal Ctl As ColumnMappingSet.ColumnMapping, ByVal r As Integer, ByVal c As Integer)
+    Private Sub StyleLayoutCell(ByVal Ctl As ColumnMapping, ByVal r As Integer, ByVal c As Integer)
 
         Dim q As Label
         Dim g_Bitmap As Bitmap

@@ -21,13 +21,13 @@ Partial Public Class frmAccrualImportLayout
         Dim iInfoCol As Integer
         Dim iInfoRow As Integer
 
-        objFileDetails = gobjBridaToClient.ListGenericAccruals(ForPayrollFormat, PayGroupBatch)
+        objFileDetails = Helpers.ImportHelpers.LookupAccrualMapping(ForPayrollFormat, PayGroupBatch)
         ' With no saved mapping, the cursor reset and the clearing of IsInitializing at the end
         ' are skipped too.
         If objFileDetails Is Nothing Then Exit Sub
 
         If rdSdownAcrrualAcross.Checked Then
-            For Each objCell As ColumnMappingSet.ColumnMapping In SecondLayoutMapping
+            For Each objCell As ColumnMapping In SecondLayoutMapping
                 ' The first-heading cell is styled only when the headings fit in one row. A saved
                 ' heading row of 3 becomes grid row 4.
                 If objCell.Code = StringTable.StringTable.GetMessageText(313586) AndAlso objFileDetails.FirstRowOfColHeadings = objFileDetails.LastRowOfColHeadings Then
@@ -55,7 +55,7 @@ Partial Public Class frmAccrualImportLayout
                 If iFirstHeadingCol > 0 And iLastHeadingCol > 0 Then Exit For
             Next
 
-            For Each objCell As ColumnMappingSet.ColumnMapping In SecondLayoutMapping
+            For Each objCell As ColumnMapping In SecondLayoutMapping
                 Select Case objCell.Code
                     Case StringTable.StringTable.GetMessageText(25906)
                         StyleLayoutCell(objCell, objFileDetails.FirstRowOfColHeadings + 1, iFirstHeadingCol)
@@ -72,7 +72,7 @@ Partial Public Class frmAccrualImportLayout
                 objMapCols = objFileDetails.AccrualInfo(iMapCounter)
                 strColName = objMapCols.ColName
 
-                For Each objCell As ColumnMappingSet.ColumnMapping In ThirdLayoutMapping
+                For Each objCell As ColumnMapping In ThirdLayoutMapping
                     If objCell.Code = objMapCols.DesignerButtonText Then
                         iFoundCol = objMapCols.ColNum + 1 'Need to +1 at grid assignment.
                         iFoundRow = 0
@@ -88,7 +88,7 @@ Partial Public Class frmAccrualImportLayout
 
                 ' The same entry is matched again here, so one code can be styled in both
                 ' mappings.
-                For Each objCell As ColumnMappingSet.ColumnMapping In LayoutMapping
+                For Each objCell As ColumnMapping In LayoutMapping
                     If objCell.Code = objMapCols.DesignerButtonText Then
                         iMapCol = objMapCols.ColNum + 1 'Need to +1 at grid assignment.
                         iMapRow = 0
@@ -102,7 +102,7 @@ Partial Public Class frmAccrualImportLayout
         End If
 
         For Each objIDCol As clsGenericAccrImport.ColCodePair In objFileDetails.IDList
-            For Each objCell As ColumnMappingSet.ColumnMapping In LayoutMapping
+            For Each objCell As ColumnMapping In LayoutMapping
                 If objCell.Code = objIDCol.DesignerButtonText Then
                     iIDCol = objIDCol.ColNum + 1
                     iIDRow = 0
@@ -115,7 +115,7 @@ Partial Public Class frmAccrualImportLayout
         ' Data-down accrual columns were already styled by row above.
         If Not rdDataDown.Checked Then
             For Each objInfoCol As clsGenericAccrImport.ColCodePair In objFileDetails.AccrualInfo
-                For Each objCell As ColumnMappingSet.ColumnMapping In ThirdLayoutMapping
+                For Each objCell As ColumnMapping In ThirdLayoutMapping
                     If objCell.Code = objInfoCol.DesignerButtonText Then
                         iInfoCol = objInfoCol.ColNum + 1
                         iInfoRow = 0

@@ -5,39 +5,39 @@ Partial Public Class frmAccrualImportLayout
     Private Sub BuildImportLayout()
         LayoutMapping = New ColumnMappingSet From
             {
-                New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25382)), CStr(GetResourceByIndex(50742)), Nothing),
-                New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25410)), CStr(GetResourceByIndex(80294)), Nothing),
-                New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25432)), CStr(GetResourceByIndex(80294)), Nothing),
-                New ColumnMappingSet.ColumnMapping(StringResources2.StringTable.GetMessageText(25584), CStr(GetResourceByIndex(189856)), Nothing),
-                New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25480)), StringResources2.StringTable.GetMessageText(189850), Nothing),
-                New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25520)), StringResources2.StringTable.GetMessageText(313758), Nothing)
+                New ColumnMapping(CStr(GetResourceByIndex(25382)), CStr(GetResourceByIndex(50742)), Nothing),
+                New ColumnMapping(CStr(GetResourceByIndex(25410)), CStr(GetResourceByIndex(80294)), Nothing),
+                New ColumnMapping(CStr(GetResourceByIndex(25432)), CStr(GetResourceByIndex(80294)), Nothing),
+                New ColumnMapping(StringResources2.StringTable.GetMessageText(25584), CStr(GetResourceByIndex(189856)), Nothing),
+                New ColumnMapping(CStr(GetResourceByIndex(25480)), StringResources2.StringTable.GetMessageText(189850), Nothing),
+                New ColumnMapping(CStr(GetResourceByIndex(25520)), StringResources2.StringTable.GetMessageText(313758), Nothing)
             }
         ' The TABS format reads two extra key fields.
         If ForPayrollFormat = modEnums.enmPayrollFormat.TABS Then
-            LayoutMapping.Add(New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25294)), CStr(GetResourceByIndex(189856)), Nothing))
-            LayoutMapping.Add(New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25338)), CStr(GetResourceByIndex(189856)), Nothing))
+            LayoutMapping.Add(New ColumnMapping(CStr(GetResourceByIndex(25294)), CStr(GetResourceByIndex(189856)), Nothing))
+            LayoutMapping.Add(New ColumnMapping(CStr(GetResourceByIndex(25338)), CStr(GetResourceByIndex(189856)), Nothing))
         End If
 
         If rdSdownAcrrualAcross.Checked Then
             SecondLayoutMapping = New ColumnMappingSet From
                 {
-                    New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(313658)), CStr(GetResourceByIndex(50742)), Nothing),
-                    New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(313710)), CStr(GetResourceByIndex(50742)), Nothing),
-                    New ColumnMappingSet.ColumnMapping(StringResources2.StringTable.GetMessageText(313586), StringResources2.StringTable.GetMessageText(80294), Nothing)
+                    New ColumnMapping(CStr(GetResourceByIndex(313658)), CStr(GetResourceByIndex(50742)), Nothing),
+                    New ColumnMapping(CStr(GetResourceByIndex(313710)), CStr(GetResourceByIndex(50742)), Nothing),
+                    New ColumnMapping(StringResources2.StringTable.GetMessageText(313586), StringResources2.StringTable.GetMessageText(80294), Nothing)
                 }
         ElseIf rdDataDown.Checked Then
             SecondLayoutMapping = New ColumnMappingSet From
                 {
-                    New ColumnMappingSet.ColumnMapping(StringResources2.StringTable.GetMessageText(25906), StringResources2.StringTable.GetMessageText(50742), Nothing),
-                    New ColumnMappingSet.ColumnMapping(CStr(GetResourceByIndex(25942)), CStr(GetResourceByIndex(80294)), Nothing)
+                    New ColumnMapping(StringResources2.StringTable.GetMessageText(25906), StringResources2.StringTable.GetMessageText(50742), Nothing),
+                    New ColumnMapping(CStr(GetResourceByIndex(25942)), CStr(GetResourceByIndex(80294)), Nothing)
                 }
             ' The data-down option needs one more key field in the first panel.
-            LayoutMapping.Add(New ColumnMappingSet.ColumnMapping(StringResources2.StringTable.GetMessageText(25854), CStr(GetResourceByIndex(313764)), Nothing))
+            LayoutMapping.Add(New ColumnMapping(StringResources2.StringTable.GetMessageText(25854), CStr(GetResourceByIndex(313764)), Nothing))
         End If
 
         If Not LoadAccrualEntries() Then
             Dim fileLayout As clsGenericAccrImport.clsFileMapping = Nothing
-            fileLayout = ResolvePayrollFormat(ForPayrollFormat, PayGroupBatch)
+            fileLayout = Helpers.ImportHelpers.LookupAccrualMapping(ForPayrollFormat, PayGroupBatch)
             ' A code list already supplied by the caller is kept; the saved file layout is read
             ' only when none was given.
             If AccrualCodeList Is Nothing AndAlso fileLayout IsNot Nothing AndAlso fileLayout.AccrualInfo.Count > 0 Then
@@ -51,7 +51,7 @@ Partial Public Class frmAccrualImportLayout
                 For Each AccrualInDB As String In AccrualCodeList
                     ' Blank codes are skipped so no empty label is added.
                     If AccrualInDB <> "" Then
-                        ThirdLayoutMapping.Add(New ColumnMappingSet.ColumnMapping(AccrualInDB, "", Nothing))
+                        ThirdLayoutMapping.Add(New ColumnMapping(AccrualInDB, "", Nothing))
                     End If
                 Next
             End If
@@ -124,7 +124,7 @@ Partial Public Class frmAccrualImportLayout
         For Each kv In Mappings.MYOB.AccrualMappings
             ' Only mappings for the current pay batch are taken; the rest belong to other batches.
             If kv.Batch = PayGroupBatch Then
-                ThirdLayoutMapping.Add(New ColumnMappingSet.ColumnMapping(kv.AccrualName, "", Nothing))
+                ThirdLayoutMapping.Add(New ColumnMapping(kv.AccrualName, "", Nothing))
             End If
         Next
         Return True

@@ -20,7 +20,7 @@ Partial Public Class frmAccrualImportLayout
 
     Private Sub MoveDraggedControl(ByVal ctl As Control)
         If ctl.Tag IsNot Nothing AndAlso TypeOf ctl.Tag Is DragInfo Then
-            Dim p As Point = CType(ctl.Tag, DragInfo).GetLocation(MousePosition)
+            Dim p As Point = CType(ctl.Tag, DragInfo).NewLocation(MousePosition)
             Dim r As Rectangle = Me.ClientRectangle
             ' labels location must not be deeper than rectangle borders
             If r.Contains(New Rectangle(p, ctl.Size)) Then
@@ -222,7 +222,7 @@ Partial Public Class frmAccrualImportLayout
     Public Sub LoadSelectedProfile()
 
         Dim fm As clsFileMapping = Nothing
-        fm = LoadImportFileMapping(ForPayrollFormat, PayGroupBatch)
+        fm = Helpers.ImportHelpers.LookupAccrualMapping(ForPayrollFormat, PayGroupBatch)
 
         ' With no saved mapping, the orientation buttons are left as they were.
         If fm IsNot Nothing Then

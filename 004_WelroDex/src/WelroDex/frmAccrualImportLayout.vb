@@ -112,7 +112,7 @@ Partial Public Class frmAccrualImportLayout
     End Function
 
     Friend Shared Function GetAccrualAcrossRadio(ByVal target As Object) As Object
-        Return DirectCast(target, frmAccrualImportLayout).AccrualAcrossRadioButton
+        Return DirectCast(target, frmAccrualImportLayout).rdSdownAcrrualAcross
     End Function
 
     Friend Shared Function GetCols(ByVal target As Object) As Object
@@ -230,5 +230,119 @@ Partial Public Class frmAccrualImportLayout
     Friend Shared Sub SetColumnWidth(ByVal target As Object, ByVal value As Integer)
         Global.WelroDex.frmCombinedLeaveUnavailability.SetColumnWidth(target, value)
     End Sub
+
+    Friend Shared Function ControlPointToClient(ByVal control As Object, ByVal screenPoint As Point) As Point
+        Return DirectCast(control, Control).PointToClient(screenPoint)
+    End Function
+
+    Friend Shared Function HitTestGrid(ByVal grid As Object, ByVal point As Point) As C1.Win.C1FlexGrid.HitTestInfo
+        Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGrid).HitTest(point)
+    End Function
+
+    Friend Shared Sub SetCellImage2(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal image As Object)
+        DirectCast(grid, C1FlexGridBase).SetCellImage(row, col, DirectCast(image, Image))
+    End Sub
+
+    Friend Shared Sub LateSetComplexMember(ByVal target As Object, ByVal targetType As Type, ByVal memberName As Object, ByVal arguments As Object, ByVal argumentNames As Object, ByVal typeArguments As Object, ByVal optimisticSet As Boolean, ByVal rValueBase As Boolean)
+        Global.CompilerShims.RosterHelpers.InvokeLateSetComplex(target, targetType, memberName, arguments, argumentNames, typeArguments, optimisticSet, rValueBase)
+    End Sub
+
+    Friend Shared Sub LateSetMember(ByVal target As Object, ByVal targetType As Type, ByVal memberName As Object, ByVal arguments As Object, ByVal argumentNames As Object, ByVal typeArguments As Object)
+        Global.CompilerShims.RosterHelpers.InvokeLateSet(target, targetType, memberName, arguments, argumentNames, typeArguments)
+    End Sub
+
+    Friend Shared Function GetRowAt(ByVal rows As Object, ByVal index As Integer) As Object
+        Return Global.CompilerShims.RosterHelpers.GetRowAt(rows, index)
+    End Function
+
+    Friend Shared Sub SetRowHeight(ByVal row As Object, ByVal height As Integer)
+        DirectCast(row, C1.Win.C1FlexGrid.Row).Height = height
+    End Sub
+
+    Friend Shared Sub SetCellUserData(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal value As Object)
+        DirectCast(grid, C1FlexGridBase).SetUserData(row, col, value)
+    End Sub
+
+    Friend Shared Sub SetCellStyle5(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal style As Object)
+        DirectCast(grid, C1FlexGridBase).SetCellStyle(row, col, DirectCast(style, CellStyle))
+    End Sub
+
+    Friend Shared Sub AutoSizeColumn(ByVal grid As Object, ByVal col As Integer)
+        DirectCast(grid, C1FlexGridBase).AutoSizeCol(col)
+    End Sub
+
+    Friend Shared Function GetMousePosition() As Point
+        Return Control.MousePosition
+    End Function
+
+    Friend Shared Function ToIntegerValue(ByVal value As Object) As Integer
+        Return CInt(value)
+    End Function
+
+    Friend Shared Sub DrawControlToBitmap(ByVal control As Control, ByVal bitmap As Bitmap, ByVal bounds As Rectangle)
+        control.DrawToBitmap(bitmap, bounds)
+    End Sub
+
+    Friend Shared Function GetBitmapIcon(ByVal bitmap As Bitmap) As IntPtr
+        Return bitmap.GetHicon()
+    End Function
+
+    Friend Shared Sub AddMouseUpHandler(ByVal control As Object, ByVal handler As MouseEventHandler)
+        AddHandler DirectCast(control, Control).MouseUp, handler
+    End Sub
+
+    Friend Shared Sub AddMouseDownHandler(ByVal control As Object, ByVal handler As MouseEventHandler)
+        AddHandler DirectCast(control, Control).MouseDown, handler
+    End Sub
+
+    Friend Shared Function GetObjectValueCopy(ByVal value As Object) As Object
+        Return System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(value)
+    End Function
+
+    Friend Shared Sub SetAllowEditing(ByVal grid As Object, ByVal value As Boolean)
+        DirectCast(grid, C1FlexGridBase).AllowEditing = value
+    End Sub
+
+    Friend Shared Sub SetAllowSorting(ByVal grid As Object, ByVal value As AllowSortingEnum)
+        DirectCast(grid, C1FlexGridBase).AllowSorting = value
+    End Sub
+
+    Friend Shared Sub SetAllowDragging(ByVal grid As Object, ByVal value As AllowDraggingEnum)
+        DirectCast(grid, C1FlexGridBase).AllowDragging = value
+    End Sub
+
+    ''' <summary>
+    ''' The error rows of the layout grid: white text on red.
+    ''' </summary>
+    Friend Shared Function GetHighlightColor() As Color
+        Return Color.Red
+    End Function
+
+    ''' <summary>
+    ''' Lets a field label be dragged about the form: pressing starts the drag, moving follows the
+    ''' pointer and releasing ends it.
+    ''' </summary>
+    Private NotInheritable Class ControlMouseHandler
+        Public _ownerForm As frmAccrualImportLayout
+        Public _sourceControl As Control
+
+        Public Sub HandleMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+            _ownerForm.StartDragTracking(_sourceControl)
+        End Sub
+
+        ''' <summary>
+        ''' Joined to MouseMove: the label follows the pointer.
+        ''' </summary>
+        Public Sub HandleMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+            _ownerForm.MoveDraggedControl(_sourceControl)
+        End Sub
+
+        ''' <summary>
+        ''' Joined to MouseUp: the drag ends.
+        ''' </summary>
+        Public Sub HandleMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+            _ownerForm.ClearControlDrag(_sourceControl)
+        End Sub
+    End Class
 End Class
 End Namespace

@@ -43,7 +43,7 @@ Partial Public Class frmColours
             iMaxWidth = Math.Max(iTextWidth, iMaxWidth)
         Next
 
-        If AppSettings.ControlHelpers.IsCompactView = False Then
+        If AppSettings.ControlHelpers.CaptureInProgress = False Then
             If iMaxWidth > 100 Then
                 ' Widens the window by the excess over the default 100, so a widest title of 180
                 ' adds 80; in compact view every button is 200 wide, so no widening is done.
@@ -105,7 +105,7 @@ Partial Public Class frmColours
     Private Function CreateButton(ByVal bMain As Boolean, ByVal sName As String, ByVal ctlParent As Control, Optional ByVal sText As String = "", Optional ByVal iWidth As Integer = 100) As Button
         Dim btn As Button
 
-        If AppSettings.ControlHelpers.IsCompactView = True Then
+        If AppSettings.ControlHelpers.CaptureInProgress = True Then
             btn = New NewButton
             iWidth = 200
             If bMain = True Then

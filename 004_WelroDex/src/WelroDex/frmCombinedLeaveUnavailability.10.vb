@@ -37,7 +37,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         ' Walks backwards so that removing a staff entry does not shift entries not yet visited.
         For B = GetAvailabilityListCount(_availabilityList2.Items) - 1 To 0 Step -1
-            StaffIdx = FindStaffIndexInList(StaffAPI, CStr(_availabilityList.Items(B).StaffId), True)
+            StaffIdx = FindStaffIndex(StaffAPI, CStr(_availabilityList.Items(B).StaffId), True)
             ' A staff id not found in the staff list is treated as terminated.
             If StaffIdx = -1 Then
                 Terminated = True
@@ -59,7 +59,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                     ' stay even for terminated staff.
                     If .Items(A).StartDate < Now.AddMonths(12).Date Then
                         If Terminated Then
-                            RemoveAvailabilityItemAt(.Items, A)
+                            .Items.RemoveAt(A)
                         End If
                     End If
                 Next
@@ -80,8 +80,8 @@ Partial Public Class frmCombinedLeaveUnavailability
             End If
         End If
 
-        Avail = CType(ConvertAvailabilityForPrinting(_availabilityList), clAvailability)
-        ResetControl(Me)
+        Avail = AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.ConvertToclAvailabilityForPrinting(_availabilityList)
+        ControlTools.ControlLayout.ResetCursor(Me)
     End Sub
 
     Public Sub GetSportalCounts()

@@ -37,7 +37,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' The second tab shows the confirmed and declined grid, so the layout follows the grid
         ' that is visible.
         If Me.tcRequests.SelectedIndex = 1 Then WhichGrid = Me.grdConfirmedDeclinedRequests
-        ControlHelpers.ControlHelper.vCBxwVtNuK(Me)
+        ControlTools.ControlLayout.SetWaitCursor(Me)
         ' The sender's own label holds the toggle state. The property and method are reached by
         ' name, so any sender must expose them. Swapping one message for the other flips the state
         ' that ShowColsForGrid reads.
@@ -67,7 +67,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             End If
         End If
         FitRequestPanelToGrid(WhichGrid)
-        ResetControl(Me)
+        ControlTools.ControlLayout.ResetCursor(Me)
     End Sub
 
     Private Sub grdRequests_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -115,7 +115,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         If nCol = AnyGrid.Cols(StringTable.StringTable.GetMessageText(682142)).Index Then
             LARA = Nothing
             If AnyGrid(nRow, nCol) Is Nothing Then Exit Sub
-            If GetDbValue(_utils, AnyGrid(nRow, nCol)).ToString() <> StringTable.StringTable.GetMessageText(682200) Then Exit Sub
+            If _utils.DBValue(AnyGrid(nRow, nCol)).ToString() <> StringTable.StringTable.GetMessageText(682200) Then Exit Sub
             If _attachments.ContainsKey(sUniqueKey) Then
                 LARA = _attachments(sUniqueKey)
             Else
@@ -192,7 +192,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                     nRow1 = ogAvailability.FindRow(sFind, nRow1 + 1, ogAvailability.Cols(StringTable.StringTable.GetMessageText(67442)).Index, False)
                     If nRow1 > 0 Then crTemp.r2 = nRow1
                 End While
-                SYClem1KqaAKlg0E4xym(ogAvailability, 0)
+                ClearSelectedRows(ogAvailability, 0)
                 ogAvailability.Select(crTemp, True)
                 ogAvailability.ShowCell(nRow1, 0)
             End If
@@ -206,7 +206,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                 _calMain.HighlightDates.Add(dRequestDate)
                 dRequestDate = dRequestDate.AddDays(1)
             End While
-            S4Tlep12D91CgrHvwQ5j(_calMain, CDate(AnyGrid(nRow, StringTable.StringTable.GetMessageText(67464))))
+            ShowCalendarDate(_calMain, CDate(AnyGrid(nRow, StringTable.StringTable.GetMessageText(67464))))
         End If
 
         ' This is a separate If, not part of the chain above, so it is checked after any branch
@@ -230,6 +230,49 @@ Partial Public Class frmCombinedLeaveUnavailability
             sName = sName.Replace(c, "_"c)
         Next
         Return sName
+    End Function
+
+    ''' <summary>
+    ''' Unselects every row from fromRow on, so that selecting a request's availability rows in
+    ''' list-box mode leaves only those rows selected.
+    ''' </summary>
+    Private Shared Sub ClearSelectedRows(ByVal grid As C1FlexGrid, ByVal fromRow As Integer)
+        For rowIndex As Integer = Math.Max(fromRow, 0) To grid.Rows.Count - 1
+            grid.Rows(rowIndex).Selected = False
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Scrolls the calendar by whole rows until the date is on its first row, keeping the
+    ''' weekday columns where they are. A date already on show leaves the calendar alone.
+    ''' </summary>
+    Private Shared Sub ShowCalendarDate(ByVal calendar As uctCalendar, ByVal showDate As Date)
+        Dim daysAcross As Integer = Math.Max(calendar._DaysAcross, 1)
+        Dim daysShown As Integer = daysAcross * Math.Max(calendar._DaysDown, 1)
+        Dim offset As Integer = CInt(showDate.Date.Subtract(calendar._StartDate.Date).TotalDays)
+        If offset >= 0 AndAlso offset < daysShown Then Exit Sub
+        ' Floor division, so a date before the start moves back far enough to be on show.
+        Dim rows As Integer = CInt(Math.Floor(offset / daysAcross))
+        calendar._StartDate = calendar._StartDate.AddDays(rows * daysAcross)
+    End Sub
+
+    ''' <summary>
+    ''' The order of the availability rows of one date bucket: latest start first, and for equal
+    ''' starts earliest end first, so that a row lying inside another sorts before it.
+    ''' </summary>
+    Private Shared Function CompareRowsByKey(ByVal first As Row, ByVal second As Row) As Integer
+        Dim startColumn As String = StringResources2.StringTable.GetMessageText(67464)
+        Dim endColumn As String = StringResources2.StringTable.GetMessageText(85926)
+        Dim result As Integer = Date.Compare(CDate(second(startColumn)), CDate(first(startColumn)))
+        If result <> 0 Then Return result
+        Return Date.Compare(CDate(first(endColumn)), CDate(second(endColumn)))
+    End Function
+
+    ''' <summary>
+    ''' The ticked request rows are handled in the order they stand in the grid.
+    ''' </summary>
+    Private Shared Function CompareRowsByField(ByVal first As Row, ByVal second As Row) As Integer
+        Return first.Index.CompareTo(second.Index)
     End Function
 
 End Class

@@ -164,7 +164,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             ' The portal copy is built before RemoveAt, while the index still points at this
             ' entry.
             If modSportal.SportalUsingAvailability() = True Then
-                Call AddAvailabilityEntry(a, ConvertStaffEntry(Me._availabilityList.Items(clTag.ItemIndex).StaffId, Me._availabilityList.Items(clTag.ItemIndex).Items(iAvCount)))
+                Call AddAvailabilityEntry(a, AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.ConvertEntry(Me._availabilityList.Items(clTag.ItemIndex).StaffId, Me._availabilityList.Items(clTag.ItemIndex).Items(iAvCount)))
             End If
 
             Me._availabilityList.Items(clTag.ItemIndex).Items.RemoveAt(iAvCount)

@@ -182,7 +182,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
 		' The check column is hidden only for the print and shown again afterwards.
 		WhichGrid.Cols("ColChecked").Visible = False
-		PrintGrid(New clGridPrint(WhichGrid, App.RosterHelpers.DefaultSiteName & CStr(LookupString(685884)), CStr(LookupString(685938)), False, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0))
+		Call New clGridPrint(WhichGrid, App.RosterHelpers.DefaultSiteName & CStr(LookupString(685884)), CStr(LookupString(685938)), False, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0).Print()
 		WhichGrid.Cols("ColChecked").Visible = True
 
 	End Sub
@@ -197,7 +197,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 		End If
 
 		WhichGrid.Cols("ColChecked").Visible = False
-		PrintGrid(New clGridPrint(WhichGrid, App.RosterHelpers.DefaultSiteName & "PrintDoc_22-8-2.xml", "Print Off - Leave Requests and Availability", True, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0))
+		Call New clGridPrint(WhichGrid, App.RosterHelpers.DefaultSiteName & "PrintDoc_22-8-2.xml", "Print Off - Leave Requests and Availability", True, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0).Print()
 		WhichGrid.Cols("ColChecked").Visible = True
 
 	End Sub

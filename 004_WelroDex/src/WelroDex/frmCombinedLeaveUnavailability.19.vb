@@ -218,7 +218,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                             Dim sPHols As String = Nothing
                             ' A leave date that overlaps a public holiday is removed outright, and
                             ' its request id is recorded so that request is reported as replaced.
-                            If modSportal.PHolOverlap(CStr(DateToString(workLeaveDates(nLeave).getDateOfLeave)), CStr(DateToString(workLeaveDates(nLeave).getDateOfLeave)), sPHols, arrPHols, False) Then
+                            If modSportal.PHolOverlap(CStr(workLeaveDates(nLeave).getDateOfLeave), CStr(workLeaveDates(nLeave).getDateOfLeave), sPHols, arrPHols, False) Then
 
                                 If Not String.IsNullOrEmpty(CStr(workLeaveDates(nLeave).ReqId)) Then
                                     If Not arrReplaced.Contains(CStr(workLeaveDates(nLeave).ReqId)) Then
@@ -232,7 +232,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                                 ' When there is no overlap, the leave shift is still trimmed
                                 ' against any holiday day parts found for that date.
                                 Dim dDate As Date = workLeaveDates(nLeave).getDateOfLeave
-                                Dim PH As clPubHols.Entry = CType(GetPubHolEntry(_comodFiles.PubHols, dDate), clPubHols.Entry)
+                                Dim PH As clPubHols.Entry = _comodFiles.PubHols.PubHolEntry(dDate)
                                 Dim shiftStruct As modSubmitted.clShiftStruct = CType(GetLeaveShiftStruct(workLeaveDates(nLeave)), modSubmitted.clShiftStruct)
 
                                 If PH IsNot Nothing Then
@@ -369,7 +369,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                     sLeaveInfo = CStr(LookupString(687634)) & sLeaveInfo
                     sLeaveInfo = sLeaveInfo & StringTable.StringTable.GetMessageText(687704) & Format(nMinutes / 60, CStr(LookupString(17134))) & StringTable.StringTable.GetMessageText(242170)
                     sStatusMsg = sStatusMsg & CStr(LookupString(12150)) & sLeaveInfo & StringTable.StringTable.GetMessageText(687516) & Format(Now, StringTable.StringTable.GetMessageText(687582))
-                    SendLeaveRequestStatus(Me, CInt(sEndPointReqID), StringTable.StringTable.GetMessageText(23612), "", sStatusMsg, False, modSession.DisableChangesToDataOnServer)
+                    modSportal.Send_UpdateLeaveRequestStatus(Me, CInt(sEndPointReqID), StringTable.StringTable.GetMessageText(23612), "", sStatusMsg, False, modSession.DisableChangesToDataOnServer)
                 Else
                     If arrProcessed.Contains(sEndPointReqID) Then
                         sStatusMsg = CStr(LookupString(687118))
@@ -388,7 +388,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                     End If
 
                     sStatusMsg = sStatusMsg & CStr(LookupString(687516)) & Format(Now, CStr(LookupString(687582)))
-                    SendLeaveRequestStatus(Me, CInt(sEndPointReqID), StringTable.StringTable.GetMessageText(23586), "", sStatusMsg, False, modSession.DisableChangesToDataOnServer)
+                    modSportal.Send_UpdateLeaveRequestStatus(Me, CInt(sEndPointReqID), StringTable.StringTable.GetMessageText(23586), "", sStatusMsg, False, modSession.DisableChangesToDataOnServer)
                 End If
             Next 'nReq
 

@@ -62,10 +62,10 @@ Partial Public Class frmCombinedLeaveUnavailability
             ' Each total is reloaded only under its own flag, so with only _leaveBookingEnabled set the
             ' unavailability total stays as last assigned.
             If _leaveBookingEnabled Then
-                _leaveRequestTotal = CountRequestsPending(modSportal.eRequestsTypes.LeaveRequests, _leaveBookingEnabled, AvailabilityOff)
+                _leaveRequestTotal = modSportal.NumberOf_RequestsPending(modSportal.eRequestsTypes.LeaveRequests, _leaveBookingEnabled, AvailabilityOff)
             End If
             If AvailabilityOff Then
-                _unavailabilityRequestTotal = CountRequestsPending(modSportal.eRequestsTypes.AvailabilityRequests, _leaveBookingEnabled, AvailabilityOff)
+                _unavailabilityRequestTotal = modSportal.NumberOf_RequestsPending(modSportal.eRequestsTypes.AvailabilityRequests, _leaveBookingEnabled, AvailabilityOff)
             End If
             ' Stamped after every reload, even when only one total was fetched.
             _lastRefreshTime = Now

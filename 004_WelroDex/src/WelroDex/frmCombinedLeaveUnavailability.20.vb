@@ -89,7 +89,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         Dim strReasonForRejection As String
 
         ' Sites not using the portal get no prompt and no change.
-        If Not IsSiteUsingPortal(GetSportalSiteCode()) Then
+        If Not modSportal.SiteUsingPortal(GetSportalSiteCode()) Then
             Exit Sub
         End If
         strReasonForRejection = SkinModule.PromptInput("OPTIONAL: Please type in any reason you may wish to supply for declining the request", "Decline request", CStr(LookupString(687960)))

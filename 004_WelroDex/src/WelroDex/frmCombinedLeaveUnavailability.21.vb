@@ -169,7 +169,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         If newUser.Count > 0 Then
             For Each Usercode As String In newUser
                 ' CInt throws if a user code is not numeric.
-                SendLeaveRequestStatus(Me, CInt(Usercode), StringResources2.StringTable.GetMessageText(52328), "", LookupString(688290), True, WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer)
+                modSportal.Send_UpdateLeaveRequestStatus(Me, CInt(Usercode), StringResources2.StringTable.GetMessageText(52328), "", LookupString(688290), True, WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer)
             Next
 
             ' The batch progress dialog runs only when at least one status was sent.
@@ -205,11 +205,11 @@ Partial Public Class frmCombinedLeaveUnavailability
 
     End Sub
     Private Sub RefreshGridLayout(sender As Object, e As EventArgs)
-        ApplyGridStyle(grdRequests, LookupString(320574), True)
+        GridRowUtilities.GridRowHelper.NegateColumnValues(grdRequests, LookupString(320574), True)
     End Sub
     Private Sub OnPrintGridClick(sender As Object, e As EventArgs)
         Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = grdStaffOnLeave
-        PrintGrid(New clGridPrint(grid, App.RosterHelpers.DefaultSiteName & CStr(LookupString(688522)), CStr(LookupString(688522)), False, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0))
+        Call New clGridPrint(grid, App.RosterHelpers.DefaultSiteName & CStr(LookupString(688522)), CStr(LookupString(688522)), False, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0).Print()
     End Sub
     Private Sub OnFormLoaded(sender As Object, e As EventArgs)
         LoadStaffLeaves(True)

@@ -38,7 +38,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             If gLeaveDates IsNot Nothing And includeLeave Then
                 ' The last entry is taken as the latest leave date, so gLeaveDates must be in
                 ' ascending date order.
-                lastLeaveDate = CDate(gLeaveDates(gLeaveDates.Count - 1))
+                lastLeaveDate = gLeaveDates(gLeaveDates.Count - 1).getDateOfLeave
             End If
 
             If Avail.Count > 0 And includeAvailability Then

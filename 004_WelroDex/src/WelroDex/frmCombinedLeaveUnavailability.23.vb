@@ -27,7 +27,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         If grdStaffOnLeave(row0, col0) Is Nothing Then Exit Sub
         ' Only cells showing the looked-up attachments text start a save.
-        If GetDbValue(_utils, grdStaffOnLeave(row0, col0)).ToString() <> LookupString(682200) Then Exit Sub
+        If _utils.DBValue(grdStaffOnLeave(row0, col0)).ToString() <> LookupString(682200) Then Exit Sub
 
         If Me._attachments.ContainsKey(rowkey) = False Then Exit Sub
 
@@ -105,7 +105,7 @@ Partial Public Class frmCombinedLeaveUnavailability
     End Function
 
     Private Sub RefreshLeaveView(sender As Object, e As EventArgs) Handles chkSelectAllRequestsOld.CheckedChanged
-        ApplyGridStyle(Me.grdConfirmedDeclinedRequests, LookupString(320574), True)
+        GridRowUtilities.GridRowHelper.NegateColumnValues(Me.grdConfirmedDeclinedRequests, LookupString(320574), True)
     End Sub
 
     Private Sub LoadAndFilterRequests(sender As Object, e As EventArgs)
@@ -152,7 +152,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' ReverseAvailability.
         _comodSerialise.ReadLocOpts(Me)
         _comodFiles.LocOpts.Control.ReverseAvailability = Me.chkReverse.Checked
-        _comodSerialise.WriteLocOpts()
+        _comodSerialise.WriteLocOpts(Me)
         Me.ApplyAvailabilityStyles()
     End Sub
 

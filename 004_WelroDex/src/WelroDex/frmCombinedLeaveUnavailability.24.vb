@@ -116,7 +116,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                     For Each sCode In arLeaveDates.Keys
 
                         t = StringTable.StringTable.GetMessageText(257310) & App.RosterHelpers.CurrentStaff.FullNameFromCode(sCode, True, True, True, False)
-                        t = t & StringTable.StringTable.GetMessageText(44902) & JoinStrings2(modSession.Username, sCode) & StringTable.StringTable.GetMessageText(173226)
+                        t = t & StringTable.StringTable.GetMessageText(44902) & RosterRules2.StaffRosterHelpers.GetStaffDisplayName(modSession.Username, sCode) & StringTable.StringTable.GetMessageText(173226)
                         ' The first and last dates in each list are shown as a range, or one date
                         ' if the list has a single entry; an empty list would throw here.
                         t = t & StringTable.StringTable.GetMessageText(688804) & arLeaveDates(sCode)(0).ToString(StringTable.StringTable.GetMessageText(16782))

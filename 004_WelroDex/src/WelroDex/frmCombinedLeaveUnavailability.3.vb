@@ -83,7 +83,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             For i = 0 To 6
                 Dim Col As Column
                 Col = .Cols.Add()
-                Col.Caption = GetWeekdayNameForIndex(i, True)
+                Col.Caption = _comodMain.GetWeekdayNameFromGarviDexDayIndex(i, True)
                 Col.Name = "Col" & i.ToString
                 Col.TextAlign = TextAlignEnum.CenterTop
             Next
@@ -91,7 +91,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             For j = 0 To 6
                 Dim Col As Column
                 Col = .Cols.Add()
-                Col.Caption = GetWeekdayNameForIndex(j, True)
+                Col.Caption = _comodMain.GetWeekdayNameFromGarviDexDayIndex(j, True)
                 ' Names continue from Col7 because this hidden set has the same captions as the
                 ' visible set, so only the name tells them apart.
                 Col.Name = "Col" & (j + 7).ToString

@@ -113,14 +113,14 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         If _comodFiles.Depts.Use Then
             AllowedDepartments.Clear()
-            ClearCheckCombo(cmbDeptFilter)
+            cmbDeptFilter.Clear()
             For deptIndex = 0 To _comodFiles.Depts.Items.Count - 1
                 ' A department is offered, and pre-checked, if restrictions are ignored or the
                 ' user can access it.
-                If ShouldIgnoreDeptRestrictions(Me) OrElse CheckUserCanAccessDepartment(_comodFiles.Access, _comodFiles.Access.LoggedInUserIndex, IsAccessSystemEngineer(_comodFiles.Access), _comodFiles.Depts.Items(deptIndex).Name, App.RosterHelpers.DefaultSiteName) Then
-                    AddCheckComboItem(cmbDeptFilter, _comodFiles.Depts.Items(deptIndex).Name, True)
+                If IgnoreDeptRestrictions() OrElse _comodMain.CheckUserAccessCanAccessDepartment(_comodFiles.Access, _comodFiles.Access.LoggedInUserIndex, IsAccessSystemEngineer(_comodFiles.Access), _comodFiles.Depts.Items(deptIndex).Name, App.RosterHelpers.DefaultSiteName) Then
+                    cmbDeptFilter.Add(_comodFiles.Depts.Items(deptIndex).Name, True)
                     ' The item just added is always the last one, so count minus one is its index.
-                    cmbDeptFilter.SetItemChecked(GetListItemCount(GetCheckComboItems(cmbDeptFilter)) - 1, True)
+                    cmbDeptFilter.SetItemChecked(cmbDeptFilter._Items.Count - 1, True)
                     AllowedDepartments.Add(_comodFiles.Depts.Items(deptIndex).Name)
                 End If
             Next
@@ -134,7 +134,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                     If staffDepts.Count = 0 Then
                         If Not DepartmentLookup.ContainsKey(staffCode) Then
                             staffName = mStaff.FullNameFromCode(staffCode, False, True, False, False)
-                            displayName = CStr(JoinStrings(_captionText, staffCode))
+                            displayName = RosterRules2.StaffRosterHelpers.GetStaffDisplayName(_captionText, staffCode)
                             If displayName <> "" AndAlso displayName.ToUpper() <> staffName.ToUpper() Then
                                 staffName = staffName & StringTable.StringTable.GetMessageText(44902) & displayName & StringTable.StringTable.GetMessageText(16844)
                             End If

@@ -194,10 +194,10 @@ SetText:
             dayColor = Color.Red
             label = StringResources2.StringTable.GetMessageText(23166)
         ElseIf Not showDetail Then
-            dayColor = GetHighlightColor()
+            dayColor = Color.Orange
             label = StringResources2.StringTable.GetMessageText(595628)
         Else
-            dayColor = GetHighlightColor()
+            dayColor = Color.Orange
             ' Types not listed in the Select keep this generic label even when detail is
             ' requested.
             detail = StringResources2.StringTable.GetMessageText(595628)

@@ -123,7 +123,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                         rw(StringResources2.StringTable.GetMessageText(272256)) = category
                         rw(StringResources2.StringTable.GetMessageText(564648)) = sp.RoleType
                         rw(StringResources2.StringTable.GetMessageText(682116)) = GetLeaveDate(lv)
-                        rw(StringResources2.StringTable.GetMessageText(549204)) = FormatPeriod(sp.Span)
+                        rw(StringResources2.StringTable.GetMessageText(549204)) = sp.Span.ToString()
                         rw(StringResources2.StringTable.GetMessageText(217854)) = GetPeriodMinutes(sp.Span) / 60
                         rw(StringResources2.StringTable.GetMessageText(682166)) = lv.ReqId
                         If atts IsNot Nothing Then
@@ -163,7 +163,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
                             wkd = ""
                             desc_add = ""
-                            If Not (prev_date.DayOfWeek = DayOfWeek.Sunday OrElse prev_date.DayOfWeek = DayOfWeek.Saturday OrElse modSportal.HasWeekend_Or_HasPubHols(DateToString(prev_date), CStr(prev_date), wkd, desc_add)) Then
+                            If Not (prev_date.DayOfWeek = DayOfWeek.Sunday OrElse prev_date.DayOfWeek = DayOfWeek.Saturday OrElse modSportal.HasWeekend_Or_HasPubHols(CStr(prev_date), CStr(prev_date), wkd, desc_add)) Then
                                 Exit Do
                             End If
 
@@ -253,7 +253,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         grd.Cols(StringResources2.StringTable.GetMessageText(682166)).Visible = False
 
         ' Sum the hours column into level-1 subtotal rows, grouped on column 2.
-        grd.Subtotal(AggregateEnum.Sum, 1, 2, GetColumnPosition(grd.Cols(StringResources2.StringTable.GetMessageText(217854))))
+        grd.Subtotal(AggregateEnum.Sum, 1, 2, grd.Cols(StringResources2.StringTable.GetMessageText(217854)).Index)
         ' Index 5 is the hours column in both layouts. It is given the hours format again after
         ' subtotalling.
         grd.Cols(5).Format = StringResources2.StringTable.GetMessageText(17134)

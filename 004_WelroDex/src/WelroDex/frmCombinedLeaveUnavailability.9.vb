@@ -10,7 +10,7 @@ Partial Public Class frmCombinedLeaveUnavailability
     ''' </summary>
     Public Sub ReqGridAutoSizeRowsAndCols(ByVal whichgrid As C1.Win.C1FlexGrid.C1FlexGrid)
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            AutoSizeColumns(whichgrid)
+            whichgrid.AutoSizeCols()
             whichgrid.AutoSizeRows()
             Exit Sub
         End If
@@ -18,13 +18,13 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' The redraw state is read first so that it is switched back on at the end only if it was
         ' on when this was called.
         Dim redraw As Boolean = GetGridRedraw(whichgrid)
-        AutoSizeColumns(whichgrid)
+        whichgrid.AutoSizeCols()
         SetColumnWidth(GetColumnByName(GetGridColumns(whichgrid), LookupString(682444)), 250)
-        SetWordWrap(GetNewStyle(CType(GetGridColumns(whichgrid), C1.Win.C1FlexGrid.ColumnCollection)(StringTable.StringTable.GetMessageText(682444))), True)
+        SetWordWrap(CType(GetGridColumns(whichgrid), C1.Win.C1FlexGrid.ColumnCollection)(StringTable.StringTable.GetMessageText(682444)).StyleNew, True)
         SetColumnWidth(CType(GetGridColumns(whichgrid), C1.Win.C1FlexGrid.ColumnCollection)(CStr(LookupString(682478))), 250)
         SetWordWrap(CType(GetColumnByName(whichgrid.Cols, LookupString(682478)), C1.Win.C1FlexGrid.RowCol).StyleNew, True)
-        SetMarginTop(GetCellStyleMargins(GetNewStyle(GetColumnByName(GetGridColumns(whichgrid), LookupString(495742)))), 3)
-        SetMarginBottom(CType(GetNewStyle(CType(GetGridColumns(whichgrid), C1.Win.C1FlexGrid.ColumnCollection)(StringTable.StringTable.GetMessageText(495742))), C1.Win.C1FlexGrid.CellStyle).Margins, 3)
+        CType(GetColumnByName(GetGridColumns(whichgrid), LookupString(495742)), C1.Win.C1FlexGrid.RowCol).StyleNew.Margins.Top = 3
+        CType(GetGridColumns(whichgrid), C1.Win.C1FlexGrid.ColumnCollection)(StringTable.StringTable.GetMessageText(495742)).StyleNew.Margins.Bottom = 3
         ' This column's width is capped at 200 only after the automatic sizing, and it wraps only
         ' when the cap was applied.
         If GetColumnWidth(GetColumnByName(whichgrid.Cols, StringTable.StringTable.GetMessageText(495742))) > 200 Then
@@ -32,7 +32,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             CType(GetGridColumns(whichgrid), C1.Win.C1FlexGrid.ColumnCollection)(CStr(LookupString(495742))).StyleNew.WordWrap = True
         End If
         ' Rows are sized last because wrapped row heights depend on the column widths set above.
-        AutoSizeGridRows(whichgrid)
+        whichgrid.AutoSizeRows()
         If redraw Then SetGridRedraw(whichgrid, True)
     End Sub
 
@@ -58,7 +58,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         Dim dateStaffLogic As Boolean
 
         ' The calendar needs runtime data, so nothing is loaded in the designer.
-        If IsInDesignMode(Me) Then Exit Sub
+        If frmNewLookImportDepartmentsAndRoles.IsInDesignMode(Me) Then Exit Sub
 
         ReDim DayCounts(1)
         ' There is one slot per calendar day, indexes 0 to 139. Neither loop below ever writes
@@ -80,14 +80,14 @@ Partial Public Class frmCombinedLeaveUnavailability
                 For Each leave As clsLeaveDates.clsLeaveDate In LeaveDates
                     ' Leave is kept only for dates from the start day to start plus 138, which
                     ' gives indexes 0 to 138.
-                    If CompareDates(leave.getDateOfLeave, GetCalendarStartDate(GetCalMain(Me)).AddDays(139)) >= 0 Then Continue For
-                    If CompareDates(leave.getDateOfLeave, GetCalendarStartDate(GetCalMain(Me)).AddDays(-1)) <= 0 Then Continue For
+                    If CompareDates(leave.getDateOfLeave, CType(GetCalMain(Me), uctCalendar)._StartDate.AddDays(139)) >= 0 Then Continue For
+                    If CompareDates(leave.getDateOfLeave, CType(GetCalMain(Me), uctCalendar)._StartDate.AddDays(-1)) <= 0 Then Continue For
 
                     span = GetLeaveDate(leave).Subtract(CType(GetCalMain(Me), uctCalendar)._StartDate)
-                    hold_place = CInt(RoundUpValue(span.TotalDays))
+                    hold_place = CInt(Math.Ceiling(span.TotalDays))
                     staffIndex = FindStaffIndex(App.RosterHelpers.CurrentStaff, leave.getStaffCode, False)
                     add_name = staffIndex >= 0
-                    If HasActiveFilters(Me) Then add_name = add_name AndAlso StaffInFilter(leave.getStaffCode)
+                    If FiltersPresent() Then add_name = add_name AndAlso StaffInFilter(leave.getStaffCode)
                     If Not add_name Then Continue For
 
                     ' This increment is replaced below by the number of distinct names for the
@@ -113,11 +113,11 @@ Partial Public Class frmCombinedLeaveUnavailability
                         ' then clamped to that window, and the index check later drops the two
                         ' edge days.
                         If CompareDates(endday, CType(GetCalMain(Me), uctCalendar)._StartDate.AddDays(-1)) < 0 Then dateStaffLogic = False
-                        If CompareDates(startday, GetCalendarStartDate(GetCalMain(Me)).AddDays(139)) > 0 Then dateStaffLogic = False
-                        If HasActiveFilters(Me) Then dateStaffLogic = dateStaffLogic AndAlso StaffInFilter(.StaffCode)
+                        If CompareDates(startday, CType(GetCalMain(Me), uctCalendar)._StartDate.AddDays(139)) > 0 Then dateStaffLogic = False
+                        If FiltersPresent() Then dateStaffLogic = dateStaffLogic AndAlso StaffInFilter(.StaffCode)
 
                         If dateStaffLogic Then
-                            If startday < GetCalendarStartDate(GetCalMain(Me)).AddDays(-1) Then startday = CType(GetCalMain(Me), uctCalendar)._StartDate.AddDays(-1)
+                            If startday < CType(GetCalMain(Me), uctCalendar)._StartDate.AddDays(-1) Then startday = CType(GetCalMain(Me), uctCalendar)._StartDate.AddDays(-1)
                             If endday > _calMain._StartDate.AddDays(139) Then endday = _calMain._StartDate.AddDays(139)
 
                             d = CInt(DateDiff(DateInterval.Day, startday, endday))
@@ -137,14 +137,14 @@ Partial Public Class frmCombinedLeaveUnavailability
                                 dateStaffRange([cdate]).Add(lrstaff)
                                 StaffName = App.RosterHelpers.CurrentStaff(staffIndex).FirstName & CStr(LookupString(4832)) & App.RosterHelpers.CurrentStaff(staffIndex).Surname
                                 pdid = ""
-                                pdDOW = GetSoftDayIndex([cdate])
+                                pdDOW = _comodMain.GetDayIndex([cdate])
                                 ' Dates in the second roster week use day indexes shifted up by 7.
                                 If GetRosterWeekForDate(.StartDate, [cdate]) = 2 Then pdDOW += 7
                                 pd = New clPeriod(New clTime(0), New clTime(1440))
                                 pdid = _comodFiles.Avail.Available([cdate], pdDOW, pd, lrstaff, StaffName)
                                 If pdid = "" Then Continue For
 
-                                span = [cdate].Subtract(GetCalendarStartDate(GetCalMain(Me)))
+                                span = [cdate].Subtract(CType(GetCalMain(Me), uctCalendar)._StartDate)
                                 hold_place = CInt(Math.Ceiling(span.TotalDays))
                                 ' The condition restricts writes to the calendar days from the
                                 ' start to start plus 138.
@@ -168,19 +168,19 @@ Partial Public Class frmCombinedLeaveUnavailability
                 Next
             End If
         Catch ex As Exception
-            ShowMessage(Me, FormatException(ex), StringTable.StringTable.GetMessageText(5122), MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            ShowMessage(Me, ex.Message, StringTable.StringTable.GetMessageText(5122), MessageBoxButtons.OK, MessageBoxIcon.Hand)
         End Try
 
         ' This runs even after an error, so the calendar shows whatever was counted before the
         ' failure.
-        SetOnLeaveCounts(GetCalMain(Me), DayCounts)
+        CType(GetCalMain(Me), uctCalendar)._SetCountOfOnLeave(DayCounts)
         CType(GetCalMain(Me), uctCalendar)._setStaffNamesOnLeave(StaffNamesByDay)
     End Sub
 
     Public Function StaffInFilter(ByVal StaffCode As String) As Boolean
         StaffInFilter = True
         ' When filters are active, SelectedStaff must not be Nothing.
-        If HasActiveFilters(Me) Then StaffInFilter = SelectedStaff.Contains(StaffCode)
+        If FiltersPresent() Then StaffInFilter = SelectedStaff.Contains(StaffCode)
     End Function
 
     Public Overridable Function FiltersPresent() As Boolean

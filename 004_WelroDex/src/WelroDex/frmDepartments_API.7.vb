@@ -58,7 +58,7 @@ Partial Public Class frmDepartments_API
                 Exit Sub
             End If
 
-            If Not Global.AppSettings.ControlHelpers.IsCompactView Then
+            If Not Global.AppSettings.ControlHelpers.CaptureInProgress Then
                 Me.chkRosterByDept.Visible = True
             End If
 

@@ -12,6 +12,26 @@ Public Class frmExportVcal
     Dim onefile As Boolean
     Dim onlyProcessUserSite As Boolean
 
+    ''' <summary>
+    ''' The designer's own constructor.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' The dates limit the range offered on the form (a year past the last date). Availability
+    ''' is exported in one file with the leave when includeAvailability is set; leave booked at
+    ''' the user's site is exported when includeLeave is set.
+    ''' </summary>
+    Public Sub New(ByVal startDate As Date, ByVal stopDate As Date, ByVal includeAvailability As Boolean, ByVal includeLeave As Boolean)
+        InitializeComponent()
+        Start = startDate
+        Stop_Renamed = stopDate
+        onefile = includeAvailability
+        onlyProcessUserSite = includeLeave
+    End Sub
+
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
         Me.Close()
     End Sub

@@ -62,7 +62,7 @@ Partial Public Class frmImportAccruals
         ' Values above 1000 are file-mapped formats whose payroll format is the value divided by
         ' 1000. For example, 5003 \ 1000 gives 5.
         If cboDataFormat.SelectedValue > 1000 Then
-            FileMap = GetPayrollFormatSetting(CType(CInt(cboDataFormat.SelectedValue \ 1000), modEnums.enmPayrollFormat), PayGroupBatch)
+            FileMap = Helpers.ImportHelpers.LookupAccrualMapping(CType(CInt(cboDataFormat.SelectedValue \ 1000), modEnums.enmPayrollFormat), PayGroupBatch)
         End If
         ' If no mapping is found, the profile name passed to the import stays empty.
         If FileMap IsNot Nothing Then
@@ -152,7 +152,7 @@ Partial Public Class frmImportAccruals
                             bSuccess = False
                             ' The Using block disposes the delay cursor even if the import throws.
                             Using oDelayCursor As New DelayCursor(Me)
-                                bSuccess = ImportUsingFileMap(AccrualCode)
+                                bSuccess = ImportAccruals(AccrualCode)
                             End Using
                             If bSuccess Then
                                 Me.Cursor = Cursors.Default
@@ -172,7 +172,7 @@ Partial Public Class frmImportAccruals
                         ElseIf _comodMain.UsingMYOBCloud(IsSiteLocked) Then
                             PopulateAccrualGrid()
                         Else
-                            ImportMyobDesktopAccruals()
+                            ImportMYOBGetAccrualBalances()
                         End If
                         btnNextStep.Text = GetImportStatusText()
                         btnPreviousStep.Enabled = True
@@ -226,7 +226,7 @@ Partial Public Class frmImportAccruals
                         If _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_DALSALIO Then
                             ProcessAccrualImport()
                         ElseIf _garviDexSettings.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN Then
-                            ImportMicropayMeridianAccruals()
+                            ProcessAccrualImport()
                         End If
                         btnNextStep.Text = GetImportStatusText()
                         btnPreviousStep.Enabled = True

@@ -109,7 +109,7 @@ Partial Public Class frmImportAccruals
                 ' tag. Otherwise they are matched by full name.
                 If cboDataFormat.Text = "" Then
                     Dim rowTag As String = CStr(UctGridConvertedData.usrRows(fileRow).Tag)
-                    staffIndex = FindStaffByExternalCode(staff, siteName, rowTag, False)
+                    staffIndex = staff.IndexOfExternalPayrollCode(siteName, rowTag, False)
                 Else
                     'get the index of that name in the bridato staff file
                     staffIndex = staff.IndexOfName(loEntry.FullName(False, False, False, False), False, False, siteName)
@@ -207,7 +207,7 @@ Partial Public Class frmImportAccruals
 
             ' Progress only advances when a site saves. A site whose settings cannot be read, or
             ' whose save fails, leaves the bar short.
-            If SetAccrualBalances(Me, importSiteName, TSProcessDate, AsAccruals, False) Then
+            If AccrualUtilsv2_0.modAPIAccrualv2_0.SetAccrualBalances(Me, importSiteName, TSProcessDate, AsAccruals, False) Then
                 SetProgressValue(siteCounter + 1)
             End If
         Next

@@ -98,10 +98,10 @@ Partial Public Class frmImportAccruals
                 ' In multi-site mode, sites with no entry in _multiSiteImports are skipped. Rows
                 ' are added only when the balances apply successfully.
                 If MultiSiteImport Then
-                    ReadPayGroupsCentrally(_garviDexSettings.Sites(settingsIndex).PayGroupBatch)
+                    _comodSerialise.CentralisedReadPayGroups(_garviDexSettings.Sites(settingsIndex).PayGroupBatch)
 
                     If _multiSiteImports.ContainsKey(siteKey) Then
-                        If ApplyAccrualBalances(_multiSiteImports(siteKey), siteKey) Then
+                        If _multiSiteImports(siteKey).SetAccrualBalancesGarvidexAndStaff(siteKey) Then
                             AddAccrualRows(_multiSiteImports(siteKey).StaffList, _multiSiteImports(siteKey).APIBalances, siteNumber, siteKey, settingsIndex)
                         End If
                     End If
@@ -133,7 +133,7 @@ Partial Public Class frmImportAccruals
             sftp.Connect()
 
             If sftp.IsConnected Then
-                localFolder = GetGlobalPath(_comodFiles.Paths, GetSessionHost(), Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(335746)
+                localFolder = _comodFiles.Paths.[Global](CStr(GetSessionHost()), Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(335746)
 
                 If Not Directory.Exists(localFolder) Then
                     Directory.CreateDirectory(localFolder)
@@ -159,7 +159,7 @@ Partial Public Class frmImportAccruals
 
                         ' The Using block closes the local stream before the rename below, because
                         ' an open handle would block the rename.
-                        Using localStream As Stream = OpenFileForWrite(localFolder & StringTable.StringTable.GetMessageText(17466) & remoteName)
+                        Using localStream As Stream = File.Create(localFolder & StringTable.StringTable.GetMessageText(17466) & remoteName)
                             sftp.DownloadFile(connection.LookupValueD & StringTable.StringTable.GetMessageText(17466) & remoteName, localStream, Nothing)
                         End Using
 
@@ -207,7 +207,7 @@ Partial Public Class frmImportAccruals
         For infoIndex = 0 To lastInfo
             ' Staff are matched by external code first, then by first name and surname within the
             ' site. Entries matching neither are skipped without notice.
-            staffIndex = FindStaffByExternalCode(staff, siteKey, SiteInfos(dataIndex).AccrualInfo(infoIndex).StaffID, False)
+            staffIndex = staff.IndexOfExternalPayrollCode(siteKey, SiteInfos(dataIndex).AccrualInfo(infoIndex).StaffID, False)
 
             If staffIndex = -1 Then
                 staffIndex = staff.IndexOfName(SiteInfos(dataIndex).AccrualInfo(infoIndex).FirstName & StringTable.StringTable.GetMessageText(4832) & SiteInfos(dataIndex).AccrualInfo(infoIndex).Surname, False, False, siteKey)

@@ -46,7 +46,7 @@ Partial Public Class frmImportAccruals
                 ' form's own site otherwise.
                 If lngSite = -1 Then
                     If MultiSiteImport Then
-                        lngSite = FindSiteIndexByName(_garviDexSettings.Sites, MappedSite)
+                        lngSite = _garviDexSettings.Sites.IndexOf(MappedSite)
                     Else
                         lngSite = miSiteIndex
                     End If
@@ -61,7 +61,7 @@ Partial Public Class frmImportAccruals
                     mpayUse = GetGroupAtDate(_comodFiles.Groups, Now)
                     VarSite = If(_garviDexSettings.Sites(lngSite).SiteName <> "", _garviDexSettings.Sites(lngSite).SiteName, modSession.Username)
                     If MultiSiteImport Then 'ALL SITES ON IMPORT ROSTER LIST ARE PROCESSED
-                        ReadPayGroupsCentrally(_garviDexSettings.Sites(lngSite).PayGroupBatch)
+                        _comodSerialise.CentralisedReadPayGroups(_garviDexSettings.Sites(lngSite).PayGroupBatch)
                         ' Sites without a prepared import entry under this name are skipped
                         ' without notice.
                         If _multiSiteImports.ContainsKey(VarSite) Then

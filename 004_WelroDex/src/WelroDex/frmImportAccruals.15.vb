@@ -135,7 +135,7 @@ Partial Public Class frmImportAccruals
 
         strUserID = GetUserIdForPayrollSystem(_globalSettings.MYOB)
         strPassword = GetPayrollPassword(_globalSettings.MYOB)
-        strLoginID = GetMyobEmailForPayroll(_globalSettings.MYOB)
+        strLoginID = _comodMain.GetMyMYOBEmailForPayrollSystem(_globalSettings.MYOB)
         strLoginPassword = GetMyMYOBPasswordForPayrollSystem(_globalSettings.MYOB)
 
         With _globalSettings.MYOB

@@ -133,7 +133,7 @@ Partial Public Class frmImportAccruals
             sPassword = frmCred.retPassword
         End If
 
-        sError = CStr(SetKeyPayCompanyInfo(Me, sUserId, sCompany, oPayroll.UseManualXeroAuth))
+        sError = CStr(KeyPay.modKeyPay.SetCompanyInfo(Me, sUserId, sCompany, oPayroll.UseManualXeroAuth))
         oPayroll = Nothing
 
         ' SetKeyPayCompanyInfo returns an empty string on success and an error message otherwise.
@@ -181,7 +181,7 @@ Partial Public Class frmImportAccruals
             End If
 
             ' The payroll employee ID is converted to a local staff code before the index lookup.
-            sStaffCode = CStr(GetStaffCodeForPayrollCode2(_staffList, lstAccruals(iAccrual).EmployeeID, sSiteName))
+            sStaffCode = _staffList.GetStaffCodeForPayrollCode(CStr(lstAccruals(iAccrual).EmployeeID), sSiteName)
             iStaffIndex = _staffList.IndexOf(sStaffCode, False)
 
             If iStaffIndex <> -1 Then

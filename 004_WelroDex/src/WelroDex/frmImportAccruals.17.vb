@@ -25,7 +25,7 @@ Partial Public Class frmImportAccruals
 
         ' The credentials are loaded into the MYOB settings first because the company lookup below
         ' uses them.
-        GetMyobEmailForPayroll(_globalSettings.MYOB)
+        _comodMain.GetMyMYOBEmailForPayrollSystem(_globalSettings.MYOB)
         _comodMain.GetMyMYOBPasswordForPayrollSystem(_globalSettings.MYOB)
         GetMyobUserId(_globalSettings.MYOB)
         _comodMain.GetPasswordForPayrollSystem(_globalSettings.MYOB)
@@ -39,7 +39,7 @@ Partial Public Class frmImportAccruals
         ' If no company file is resolved, nothing is requested and only the final grid reset runs.
         If DialogLauncher.PayrollDatabaseFactory.TryResolveMyobCompany(Me, _globalSettings.MYOB, _garviDexSettings.Sites(miSiteIndex).SiteName, sCompanyFile, sTempMYOBName, False, False, Nothing) Then
             ' Saved only after the company file has been resolved.
-            SaveSessionSettings(sCompanyFile, _globalSettings.MYOB)
+            Payroll.Integration.ReckonApiBridge.LoadPayrollCredentials(sCompanyFile, _globalSettings.MYOB)
 
             Try
                 sResponseXml = ""
@@ -65,9 +65,9 @@ Partial Public Class frmImportAccruals
                     ' added.
                     If oQbxml.QBXMLMsgsRs.EmployeeQueryRs.StatusCode >= 0 Then
                         If oQbxml.QBXMLMsgsRs.EmployeeQueryRs.EmployeeRet IsNot Nothing Then
-                            SetProgressRange(GetReckonEmployeeCount(oQbxml.QBXMLMsgsRs.EmployeeQueryRs.EmployeeRet))
+                            SetProgressRange(oQbxml.QBXMLMsgsRs.EmployeeQueryRs.EmployeeRet.Count)
                             ' With zero employees this is -1 and the loop does not run.
-                            iLastEmployee = GetReckonEmployeeCount(oQbxml.QBXMLMsgsRs.EmployeeQueryRs.EmployeeRet) - 1
+                            iLastEmployee = oQbxml.QBXMLMsgsRs.EmployeeQueryRs.EmployeeRet.Count - 1
 
                             '*********** Load Staff File
                             For i = 0 To iLastEmployee

@@ -220,7 +220,7 @@ Partial Public Class frmImportAccruals
 
         err = ""
         ' A non-empty string means the login or company selection failed.
-        err = CStr(SetReckonOneCompanyInfo(Me, sEmail, sPassword, sCompanyFile, False))
+        err = CStr(Reckon_One.modReckon_One.SetCompanyInfo(Me, sEmail, sPassword, sCompanyFile, False))
         If err <> "" Then
             modMessageBox.Show(Me, err, CStr(GetResourceString(336886)))
             Exit Sub

@@ -66,7 +66,7 @@ Partial Public Class frmImportAccruals
 
                     If iMYOBHoursRow <> -1 Then
 
-                        iSiteIndex = _garviDexSettings.Sites.GetSiteIndex(msSiteName)
+                        iSiteIndex = _garviDexSettings.Sites.IndexOf(msSiteName)
                         ' An empty site name forces the first site. An unknown name falls back to
                         ' the form's own site index, so the check below fails only if that index
                         ' is also -1.
@@ -210,7 +210,7 @@ Partial Public Class frmImportAccruals
 
         For i = 0 To lstLeaveBalances.Count - 1
 
-            iSiteIndex = _garviDexSettings.Sites.GetSiteIndex(msSiteName)
+            iSiteIndex = _garviDexSettings.Sites.IndexOf(msSiteName)
             ' An empty site name or the default site text maps to the first site. So does a
             ' single-site, non-bureau setup whose only site carries that text.
             If msSiteName = "" OrElse msSiteName = StringTable.StringTable.GetMessageText(25274) Then iSiteIndex = 0

@@ -52,7 +52,7 @@ Partial Public Class frmImportAccruals
 
         ClearRowAddInfo(GetUsrRows(UctGridConvertedData))
         sError = ""
-        SetXeroLoginDetails(Me, _garviDexSettings.PayrollFormat, _garviDexSettings.Sites(miSiteIndex).SiteName, GetMyobUserId(_globalSettings.MYOB), _comodMain.GetPasswordForPayrollSystem(_globalSettings.MYOB), _globalSettings.MYOB.UseManualXeroAuth, _globalSettings.MYOB.UseFullManualXeroAuth, sCompanyId)
+        XeroJSON.modXero.SetLoginDetails(Me, _garviDexSettings.PayrollFormat, _garviDexSettings.Sites(miSiteIndex).SiteName, GetMyobUserId(_globalSettings.MYOB), _comodMain.GetPasswordForPayrollSystem(_globalSettings.MYOB), _globalSettings.MYOB.UseManualXeroAuth, _globalSettings.MYOB.UseFullManualXeroAuth, sCompanyId)
         ' The version is checked only once per session, and it decides which of the two branches
         ' below runs.
         If Not XeroJSON.modXero.CheckedVersion Then
@@ -69,7 +69,7 @@ Partial Public Class frmImportAccruals
             SetProgressRange(lstAccrualData.Count)
             For iRow = 0 To GetBasicAccrualDataCount(lstAccrualData) - 1
                 oPayGroup = CType(GetGroupAtDate(_comodFiles.Groups, GetCurrentDateTime()), clGroups.clPayGroup)
-                iStaffIndex = FindStaffByExternalCode(_staffList, msSiteName, lstAccrualData(iRow).PayrollCode, False)
+                iStaffIndex = _staffList.IndexOfExternalPayrollCode(msSiteName, lstAccrualData(iRow).PayrollCode, False)
                 sFullName = ""
                 ' A record is used only if it matches a staff member whose first listed site is
                 ' this site or resource 25274. Any other sites on that staff member are ignored.
@@ -100,11 +100,11 @@ Partial Public Class frmImportAccruals
                                     ' The change flag compares against the rounded payroll value.
                                     ' With 2 decimal places, 7.456 becomes 7.46, so a current
                                     ' balance of 7.46 is not flagged.
-                                    dNewHours = RoundDouble(lstAccrualData(iRow).Accruals(iAccrual).AccrualHours, oPayGroup.RoundAccrualsToDP)
+                                    dNewHours = Math.Round(lstAccrualData(iRow).Accruals(iAccrual).AccrualHours, oPayGroup.RoundAccrualsToDP)
                                     ' Rows are keyed by payroll code, and the columns are:
                                     ' changed, last name, first name, mapping, current hours, new
                                     ' hours.
-                                    CType(GetUsrRows(GetUctGridConvertedData(Me)), uctGrid.rowAddInfo).Add(lstAccrualData(iRow).PayrollCode, New Object() {dCurrentHours <> dNewHours, lstAccrualData(iRow).LastName, lstAccrualData(iRow).FirstName, sMapping, GetAccrualHours(_staffList, _siteAccrualBalances, sMapping, iStaffIndex), RoundDouble(lstAccrualData(iRow).Accruals(iAccrual).AccrualHours, oPayGroup.RoundAccrualsToDP)})
+                                    CType(GetUsrRows(GetUctGridConvertedData(Me)), uctGrid.rowAddInfo).Add(lstAccrualData(iRow).PayrollCode, New Object() {dCurrentHours <> dNewHours, lstAccrualData(iRow).LastName, lstAccrualData(iRow).FirstName, sMapping, GetAccrualHours(_staffList, _siteAccrualBalances, sMapping, iStaffIndex), Math.Round(lstAccrualData(iRow).Accruals(iAccrual).AccrualHours, oPayGroup.RoundAccrualsToDP)})
                                 End If
                             End If
                         Next
@@ -161,7 +161,7 @@ Partial Public Class frmImportAccruals
                             Return
                         End If
                         oGroup = _comodFiles.Groups.GetPayGroupAt(GetCurrentDateTime())
-                        iStaff = FindStaffByExternalCode(_staffList, msSiteName, sEmployeeId, False)
+                        iStaff = _staffList.IndexOfExternalPayrollCode(msSiteName, sEmployeeId, False)
                         sStaffName = ""
                         ' If no staff member matches, the payroll names are kept, but the check
                         ' below then skips this employee.

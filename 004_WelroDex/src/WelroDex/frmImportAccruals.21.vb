@@ -162,7 +162,7 @@ Partial Public Class frmImportAccruals
         ' Formats above 1000 carry a base payroll format times 1000, so integer division recovers
         ' the base used to look up the file layout.
         If mDataFormat > 1000 Then
-            AccruLayot = GetImportMapping(CType(CInt(cboDataFormat.SelectedValue \ 1000), modEnums.enmPayrollFormat), mPayGroup)
+            AccruLayot = Helpers.ImportHelpers.LookupAccrualMapping(CType(CInt(cboDataFormat.SelectedValue \ 1000), modEnums.enmPayrollFormat), mPayGroup)
         End If
 
         ShowNextStep = AccruLayot IsNot Nothing AndAlso txtFileToImport.Text <> "" AndAlso My.Computer.FileSystem.FileExists(txtFileToImport.Text)
@@ -170,7 +170,7 @@ Partial Public Class frmImportAccruals
         ' need both.
         ShowNextStep = ShowNextStep Or mDataFormat < 1000
         btnNextStep.Enabled = ShowNextStep
-        RefreshImportState()
+        RunStartupTask()
     End Sub
 
     Private Sub HandleStepChange(ByVal accrualNameCol As Integer, ByVal accrualNameRow As Integer, ByVal msg As String, ByVal accrualValue As String, ByRef uncheckAll As Boolean)

@@ -9,7 +9,7 @@ Partial Class frmImportAccruals
     Private Sub InitializeWizard(sender As Object, e As EventArgs)
         ' Returns before the pay-group lookup and grid setup so the form can open in the designer
         ' without runtime data.
-        If IsDesignMode(Me) Then
+        If ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then
             Return
         End If
 
@@ -23,7 +23,7 @@ Partial Class frmImportAccruals
             If Not AppSettings.ControlHelpers.CaptureInProgress Then
                 ' Inserted at index 1 so column 0 stays the tick column that CheckUncheckAllRows
                 ' reads.
-                DirectCast(GetGridColumns(UctGridConvertedData), uctGrid.columnAddInfo).Insert(1, 40, CStr(GetResourceString(320590)), uctGrid.enumType.TEXT, True, GetResourceString(320590), Nothing)
+                UctGridConvertedData.usrColumns.Insert(1, 40, CStr(GetResourceString(320590)), uctGrid.enumType.TEXT, True, GetResourceString(320590), Nothing)
             End If
             ' ImportMode 2 with stages 3 to 6 is the same numbering the ASCENDER branch uses. Keep
             ' the two branches in step.
@@ -49,7 +49,7 @@ Partial Class frmImportAccruals
                 AddComboItem(GetComboItems(cboDataFormat), GetResourceString(133298))
             End If
             cboDataFormat.SelectedIndex = 0
-            DirectCast(GetGridColumns(UctGridConvertedData), uctGrid.columnAddInfo).Insert(1, 40, CStr(GetResourceString(320590)), uctGrid.enumType.TEXT, True, GetResourceString(320590), Nothing)
+            UctGridConvertedData.usrColumns.Insert(1, 40, CStr(GetResourceString(320590)), uctGrid.enumType.TEXT, True, GetResourceString(320590), Nothing)
             ImportMode = 2
             ImportStage = 3
             ValidationStage = 4
@@ -111,7 +111,7 @@ Partial Class frmImportAccruals
         For rowIndex As Integer = 0 To lastRow
             ' Column 0 holds the tick. Any value that does not compare equal to True counts as
             ' unticked.
-            If CompareObjectsEqualWhen(UctGridConvertedData(0, rowIndex).Value, True, False) Then
+            If Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(UctGridConvertedData(0, rowIndex).Value, True, False) Then
                 SetRowVisible(UctGridConvertedData.usrRows(rowIndex), True)
             Else
                 SetRowVisible(UctGridConvertedData.usrRows(rowIndex), Not IsCheckBoxChecked(GetHideUntickedCheckBox(Me)))
@@ -128,7 +128,7 @@ Partial Class frmImportAccruals
     End Sub
 
     Friend Shared Function GetInstance() As frmImportAccruals
-        Return DefaultInstance
+        Return My.Forms.frmImportAccruals
     End Function
 
     Friend Shared Function GetTypeFromHandle(handle As RuntimeTypeHandle) As Type
@@ -556,6 +556,14 @@ Partial Class frmImportAccruals
 
     Friend Shared Function GetColumnName(ByVal target As Object) As Object
         Return DirectCast(target, C1.Win.C1FlexGrid.Column).Name
+    End Function
+
+    Friend Shared Function ConcatenateTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+        Return Global.App.RosterHelpers.ConcatStrings(first, second)
+    End Function
+
+    Friend Shared Function ConcatenateThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+        Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
     End Function
 End Class
 End Namespace

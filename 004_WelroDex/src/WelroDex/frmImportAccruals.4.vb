@@ -66,7 +66,7 @@ Partial Public Class frmImportAccruals
 
         grpDelim.Visible = False
 
-        txtOtherDelimitation.Enabled = optOtherDelimitation.Checked
+        txtOtherDelimitation.Enabled = rdoOtherDelimitation.Checked
 
         btnPreviousStep.Enabled = pnlWizardTwo.Visible
 
@@ -106,7 +106,7 @@ Partial Public Class frmImportAccruals
         RevisedProfileObject = Nothing
         ' The mapping file is looked up by payroll format and the site's pay group, so each pay
         ' group can have its own custom profile.
-        RevisedProfileObject = Helpers.ImportHelpers.ReadColumnMappingProfile(_garviDexSettings.PayrollFormat, myStatePayGroup)
+        RevisedProfileObject = Helpers.ImportHelpers.LookupAccrualMapping(_garviDexSettings.PayrollFormat, myStatePayGroup)
         boTest1 = (RevisedProfileObject IsNot Nothing)
 
         ImportProfiles = New List(Of KeyValuePair(Of String, modEnums.enmPayrollFormat))

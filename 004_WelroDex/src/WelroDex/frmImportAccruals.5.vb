@@ -36,7 +36,7 @@ Partial Public Class frmImportAccruals
       ' multi-site imports, no mapping is found and no custom entry is offered.
       For iCount = 0 To _multiSiteImports.Values.Count - 1
         sPayGroupBatchID = _multiSiteImports.Values(iCount).PayGroupBatchID
-        oFileMapping = GetPayrollFormatSetting(_garviDexSettings.PayrollFormat, sPayGroupBatchID)
+        oFileMapping = Helpers.ImportHelpers.LookupAccrualMapping(_garviDexSettings.PayrollFormat, sPayGroupBatchID)
         If oFileMapping IsNot Nothing Then Exit For
       Next
     End If
@@ -110,7 +110,7 @@ Partial Public Class frmImportAccruals
     ' entry. If no format fits, the user is told and the form closes.
     If cboDataFormat.Items.Count <> 0 Then
       cboDataFormat.SelectedIndex = 0
-      UpdateDataFormatSettings()
+      UpdateNextButtonState()
     Else
       MessageDialogs.MessageBoxCompat.ShowMessage(Me, GetResourceString(333186), MsgBoxStyle.OkOnly, Nothing)
       Close()
@@ -127,7 +127,7 @@ Partial Public Class frmImportAccruals
     Dim iSite As Integer
     Dim iStaff As Integer
 
-    If ColourNormaliser.DesignModeChecker.IsRunningInDesigner(Me) Then Exit Sub
+    If ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then Exit Sub
 
     Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
 
@@ -150,18 +150,18 @@ Partial Public Class frmImportAccruals
         ' of the site with that name is used. If no site matches, no batch is read and mpayUse is
         ' left unchanged.
         If sSeparatePayrollSite = "" Then
-          ReadPayGroupsCentrally(_garviDexSettings.Sites(miSiteIndex).PayGroupBatch)
+          _comodSerialise.CentralisedReadPayGroups(_garviDexSettings.Sites(miSiteIndex).PayGroupBatch)
           mpayUse = GetGroupAtDate(_comodFiles.Groups, Now)
         Else
           For iSite = 0 To _garviDexSettings.Sites.Count - 1
             If _garviDexSettings.Sites(iSite).SiteName = sSeparatePayrollSite Then
-              ReadPayGroupsCentrally(_garviDexSettings.Sites(iSite).PayGroupBatch)
+              _comodSerialise.CentralisedReadPayGroups(_garviDexSettings.Sites(iSite).PayGroupBatch)
               mpayUse = GetGroupAtDate(_comodFiles.Groups, GetCurrentDateTime())
               Exit For
             End If
           Next
         End If
-        ReadPayGroupsCentrally("")
+        _comodSerialise.CentralisedReadPayGroups("")
       End If
 
       oAccrualStaffList = Nothing

@@ -39,7 +39,7 @@ Partial Public Class frmImportAccruals
                 If fPayFormat > 1000 Then
                     fPayFormat = CType(CInt(fPayFormat) \ 1000, enmPayrollFormat)
 
-                    oPayFmt = ImportHelpers.GarviDexPayFileMap(fPayFormat, sPGBatchID)
+                    oPayFmt = Helpers.ImportHelpers.LookupAccrualMapping(fPayFormat, sPGBatchID)
 
                     If oPayFmt IsNot Nothing Then Exit For
                 End If
@@ -51,7 +51,7 @@ Partial Public Class frmImportAccruals
             If fSiteFormat > 1000 Then
                 fSiteFormat = CType(CInt(fSiteFormat) \ 1000, enmPayrollFormat)
 
-                oPayFmt = ImportHelpers.GarviDexPayFileMap(fSiteFormat, sPGBatchID)
+                oPayFmt = Helpers.ImportHelpers.LookupAccrualMapping(fSiteFormat, sPGBatchID)
             End If
         End If
 

@@ -86,10 +86,10 @@ Partial Public Class frmImportAccruals
 
         ' The form's accrual state is cloned here and restored at the end, because each site in
         ' the loop below overwrites these fields with its own data.
-        If _siteAccruals Is Nothing Then
+        If goAccruals Is Nothing Then
             siteAccrualsBackup = Nothing
         Else
-            siteAccrualsBackup = _comodMain.Clone(Of clAccruals)(_siteAccruals)
+            siteAccrualsBackup = _comodMain.Clone(Of clAccruals)(goAccruals)
         End If
 
         If _staffList Is Nothing Then
@@ -158,7 +158,7 @@ Partial Public Class frmImportAccruals
                 End If
             End If
 
-            If Not IsValidFileFormat(filename, clsGenericAccrImport.eFileFormatType.CSV) Then
+            If Not clsGenericAccrImport.ValidFileFormat(filename, clsGenericAccrImport.eFileFormatType.CSV) Then
                 Throw New System.Exception(txtFileToImport.Text & Global.StringTable.StringTable.GetMessageText(333694))
             End If
 
@@ -267,8 +267,8 @@ Partial Public Class frmImportAccruals
                     Continue For
                 End If
 
-                fileMapping = GetPayrollFormatSetting(CType(CInt(GetCboDataFormat(Me).SelectedValue \ 1000), modEnums.enmPayrollFormat), batchId)
-                LoadSiteAccrualInfo(siteImport, fileFormatToUse, _garviDexSettings, _globalSettings, filename, fileMapping, batchId, siteCode)
+                fileMapping = Helpers.ImportHelpers.LookupAccrualMapping(CType(CInt(GetCboDataFormat(Me).SelectedValue \ 1000), modEnums.enmPayrollFormat), batchId)
+                siteImport.GetInfoforSite(fileFormatToUse, _garviDexSettings, _globalSettings, filename, fileMapping, batchId, siteCode)
                 ' DoEvents keeps the form responsive between sites.
                 Application.DoEvents()
 
@@ -354,7 +354,7 @@ Partial Public Class frmImportAccruals
                     ' the pay-group lookup below read _staffList, _siteAccrualBalances and
                     ' mpayUse. The values saved at the start are put back after the loop.
                     If matchedSite >= 0 Then
-                        _siteAccruals = siteImport.SiteAccruals
+                        goAccruals = siteImport.SiteAccruals
                         _staffList = siteImport.StaffList
                         mpayUse = siteImport.PayGroupsForBatch
                         _siteAccrualBalances = siteImport.APIBalances
@@ -453,7 +453,7 @@ Partial Public Class frmImportAccruals
         InitializeAccrualGrid(lastRow, siteCountInFile, siteAccrualCounts.Count, totalAccruals, totalErrors, staffWithAccruals, staffWithoutAccruals, terminatedStaff)
 
         ' Restored on both branches, so the form's state is the same as before the import.
-        _siteAccruals = siteAccrualsBackup
+        goAccruals = siteAccrualsBackup
         _staffList = staffListBackup
         mpayUse = payGroupBackup
         _siteAccrualBalances = balancesBackup

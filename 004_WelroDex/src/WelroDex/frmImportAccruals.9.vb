@@ -64,7 +64,7 @@ CheckFileType:
                 txtFileToImport.Text = tabsCsvFile
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, GetResourceString(333584) & tabsCsvFile & GetResourceString(312314), MsgBoxStyle.OkOnly, Nothing)
 
-                If Not IsValidFileFormat(txtFileToImport.Text, clsGenericAccrImport.eFileFormatType.CSV) Then
+                If Not clsGenericAccrImport.ValidFileFormat(txtFileToImport.Text, clsGenericAccrImport.eFileFormatType.CSV) Then
                     Throw New Exception(txtFileToImport.Text & GetResourceString(334378))
                 End If
 
@@ -158,7 +158,7 @@ CheckFileType:
             ' The combo value holds the payroll format in its thousands. For example, 3005 \ 1000
             ' gives 3. Integer division drops the remainder.
             _payrollFormat = CType(CInt(cboDataFormat.SelectedValue \ 1000), modEnums.enmPayrollFormat)
-            clfm = CType(GetPayrollFormatSetting(_payrollFormat, payGroupBatch), clsGenericAccrImport.clsFileMapping)
+            clfm = Helpers.ImportHelpers.LookupAccrualMapping(_payrollFormat, payGroupBatch)
 
             clAccrualImport = New clsGenericAccrImport(_fileFormatType, txtFileToImport.Text, ename, _garviDexSettings.PayrollFormat, _staffList, clfm, Now, payGroupBatch, efiletype, _globalSettings)
 

@@ -83,11 +83,11 @@ Namespace WelroDex
 
                 ' The grid is cleared only after every early exit has passed, so a cancelled
                 ' prompt or a missing setting leaves earlier rows in place.
-                UctGrid1.usrRows.Clear()
+                UctGridConvertedData.usrRows.Clear()
 
                 Using connection As New Odbc.OdbcConnection(connectionString)
 
-                    Dim table As DataTable = CType(CallByName(LoadOdbcDataSet(Me, GetResourceItem(349284), connection), GetResourceItem(349334), CallType.Get, 0), DataTable)
+                    Dim table As DataTable = CType(CallByName(Utils.GetODBCDataSet(Me, CStr(GetResourceItem(349284)), connection), GetResourceItem(349334), CallType.Get, 0), DataTable)
                     Dim command As New Odbc.OdbcCommand
 
                     For Each row As DataRow In table.Rows
@@ -121,7 +121,7 @@ Namespace WelroDex
                                     ' Matching uses the payroll code or the full name, depending
                                     ' on the radio button. An index of -1 means no roster match,
                                     ' so the row is listed as new.
-                                    If rbPayrollCode.Checked Then
+                                    If rdoPayrollCode.Checked Then
                                         staffIndex = IndexOfExternalPayrollCode(_staffList, LookupKey, employeeCode, False, False, False)
                                     Else
                                         Dim newStaff As New clStaff.Entry
@@ -133,7 +133,7 @@ Namespace WelroDex
                                     If staffIndex = -1 Then
 
                                         ' New staff have no group, gender or start date yet.
-                                        UctGrid1.usrRows.Add(Nothing, New Object() {True, lastname, firstname, baserate, dob, group, "", employeeCode, email, "", gender, startdate, False})
+                                        UctGridConvertedData.usrRows.Add(Nothing, New Object() {True, lastname, firstname, baserate, dob, group, "", employeeCode, email, "", gender, startdate, False})
 
                                     Else
 
@@ -190,7 +190,7 @@ Namespace WelroDex
 
                                         ' Matched staff with no differences are not listed.
                                         If changed Then
-                                            UctGrid1.usrRows.Add(Nothing, New Object() {True, lastname, firstname, baserate, dob, group, "", employeeCode, email, "", gender, startdate, True})
+                                            UctGridConvertedData.usrRows.Add(Nothing, New Object() {True, lastname, firstname, baserate, dob, group, "", employeeCode, email, "", gender, startdate, True})
                                         End If
 
                                         id = Nothing

@@ -41,8 +41,8 @@ Partial Public Class frmImportStaff_API
         CType(GetGridRows(GetConvertedDataGrid(Me)), uctGrid.rowAddInfo).Clear()
 
         'load the group column with the pay rate groups for this site only
-        CType(UctGridConvertedData.ColumnInfo(10), uctGrid.columnInfo).ComboList.Items.Clear()
-        CType(UctGridConvertedData.ColumnInfo(10), uctGrid.columnInfo).ComboList.Populate(PayGroupNames)
+        UctGridConvertedData.usrColumns(10).ComboList.Items.Clear()
+        UctGridConvertedData.usrColumns(10).ComboList.Populate(PayGroupNames)
 
         'get the API details for this site
         Dim err As String = ""
@@ -213,7 +213,7 @@ Partial Public Class frmImportStaff_API
                         ' Staff are matched by payroll code when that option is chosen, otherwise
                         ' by full name.
                         If CType(GetPayrollCodeRadio(Me), RadioButton).Checked Then
-                            idx = FindStaffIndexByExternalCode(App.RosterHelpers.CurrentStaff, LookupKey, payrollCode, False)
+                            idx = App.RosterHelpers.CurrentStaff.IndexOfExternalPayrollCode(LookupKey, payrollCode, False)
                         Else
                             muc = New clStaff.Entry
                             muc.Surname = sName

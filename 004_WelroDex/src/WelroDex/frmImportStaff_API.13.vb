@@ -86,7 +86,7 @@ Partial Public Class frmImportStaff_API
         ' still applied.
         If DialogLauncher.PayrollDatabaseFactory.TryResolveMyobCompany(Me, Mappings, AECodeDB, myUserID, MyPassword, False, False, MyAdvancedSettings) Then
 
-            SetMyobSettings(myUserID, Mappings)
+            Payroll.Integration.ReckonApiBridge.LoadPayrollCredentials(myUserID, Mappings)
 
             Try
 
@@ -231,7 +231,7 @@ Partial Public Class frmImportStaff_API
                                         If strRate = StringTable.StringTable.GetMessageText(5324) Then
                                             tMyobRate = MyNewStaffMember.BaseHourlyRate
                                         Else
-                                            tMyobRate = ParseSingle(strRate)
+                                            tMyobRate = CSng(strRate)
                                         End If
 
                                         blnRateMatches = (tMyobRate = MyNewStaffMember.BaseHourlyRate)
@@ -247,13 +247,13 @@ Partial Public Class frmImportStaff_API
 
                                         strCurrentStartDate = ""
 
-                                        ' If ToString throws, FormatDateText is used instead, so
+                                        ' If ToString throws, CStr is used instead, so
                                         ' strCurrentStartDate always ends up with text or stays
                                         ' blank.
                                         Try
                                             strCurrentStartDate = MyNewStaffMember.StartDate.Value.ToString()
                                         Catch ex As Exception
-                                            strCurrentStartDate = FormatDateText(MyNewStaffMember.StartDate.Value)
+                                            strCurrentStartDate = CStr(MyNewStaffMember.StartDate.Value)
                                         End Try
 
                                         If strStartDate IsNot Nothing OrElse strCurrentStartDate = "" Then

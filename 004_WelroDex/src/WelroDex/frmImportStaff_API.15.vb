@@ -45,7 +45,7 @@ Partial Public Class frmImportStaff_API
 
         ' The grid and the pay group list in column 10 are rebuilt on every run, so rows from an
         ' earlier import never remain.
-        ClearRowAddInfo(GetGridRows(UctGridConvertedData))
+        CType(GetGridRows(UctGridConvertedData), uctGrid.rowAddInfo).Clear()
         DirectCast(GetColumnComboList(GetGridColumn(UctGridConvertedData, 10)), uctGrid.clsComboList).Items.Clear()
         DirectCast(GetGridColumn(UctGridConvertedData, 10), uctGrid.columnInfo).ComboList.Populate(PayGroupNames)
 
@@ -76,7 +76,7 @@ Partial Public Class frmImportStaff_API
             UserID = frmCred.retUserID
         End If
 
-        ErrorMsg = CStr(SetReckonCompanyInfo(Me, UserEmail, Password, BookID, MYOB.UseManualXeroAuth))
+        ErrorMsg = CStr(Reckon_One.modReckon_One.SetCompanyInfo(Me, UserEmail, Password, BookID, MYOB.UseManualXeroAuth))
         MYOB = Nothing
 
         ' Any non-empty message from sign-in stops the import before employees are read.
@@ -150,7 +150,7 @@ Partial Public Class frmImportStaff_API
             'does staff exists
             StaffIDX = -1
             If rdoPayrollCode.Checked Then
-                StaffIDX = FindStaffIndexByExternalCode(App.RosterHelpers.CurrentStaff, LookupKey, ExternalKey, False)
+                StaffIDX = App.RosterHelpers.CurrentStaff.IndexOfExternalPayrollCode(LookupKey, ExternalKey, False)
             Else
                 rStaff = New clStaff.Entry
                 rStaff.Surname = LastName
@@ -194,7 +194,7 @@ Partial Public Class frmImportStaff_API
 
                 EmailMatches = (ClockEmail = Email)
 
-                StartDateMatches = Item.StartDate.Set AndAlso StartDate = FormatDateText(Item.StartDate.Value)
+                StartDateMatches = Item.StartDate.Set AndAlso StartDate = CStr(Item.StartDate.Value)
 
                 ' A payroll rate of 0 never counts as a mismatch: 0 against 25 matches, while 26
                 ' against 25 does not.

@@ -27,7 +27,7 @@ Partial Public Class frmImportStaff_API
 
         Dim EntryPayGroup As String
 
-        ClearRowAddInfo(GetGridRows(GetConvertedDataGrid(Me)))
+        CType(GetGridRows(GetConvertedDataGrid(Me)), uctGrid.rowAddInfo).Clear()
         CType(GetGridColumn(GetConvertedDataGrid(Me), 10), uctGrid.columnInfo).ComboList.Populate(PayGroupNames)
 
         LochRateID = ""
@@ -44,7 +44,7 @@ Partial Public Class frmImportStaff_API
 
         ' The token must be set before GetEmployees runs. A non-empty result is an error message
         ' to show.
-        strError = CStr(SetHrAccessToken(GarvidexSettings.Sites(SiteIndex).SiteName, LochRateID))
+        strError = CStr(HR3._comodHR3.SetAccessToken(GarvidexSettings.Sites(SiteIndex).SiteName, LochRateID))
         If strError <> "" Then
             MessageBox.modMessageBox.Show(Me, strError, CStr(GetResourceItem(349460)))
             Exit Sub

@@ -78,7 +78,7 @@ Partial Public Class frmImportStaff_API
         End With
 
         ' A non-empty result is an error text to show. An empty one means the company was set up.
-        iErrorCode = CStr(SetPayrollCompanyInfo(GarvidexSettings.Sites(SiteIndex).SiteName, sCompanyFile, username, sPW, Not _comodFiles.GlobalSettings.MYOB.AllocTSToDay))
+        iErrorCode = CStr(IPayroll._comodIPayroll.SetCompanyInfo(GarvidexSettings.Sites(SiteIndex).SiteName, sCompanyFile, username, sPW, Not _comodFiles.GlobalSettings.MYOB.AllocTSToDay))
 
         If iErrorCode <> "" Then
             ShowMessageWithCaption(Me, iErrorCode, StringTable.StringTable.GetMessageText(349460))
@@ -200,7 +200,7 @@ Partial Public Class frmImportStaff_API
                     With Me.UctGridConvertedData
                         ' The last value flags whether the row updates existing roster staff
                         ' (True) or adds new staff (False).
-                        .usrRows.Add(, True, sGoodStaffSurname, sGoodStaffFirstName, f, sGoodstaffBirthDate, sGoodStaffPayGroup, "", sGoodStaffExternalPayrollCode, sGoodStaffEmail, sGoodStaffMobile, sGoodStaffGender, sStartDate, iFoundRow <> -1)
+                        .usrRows.Add(Nothing, True, sGoodStaffSurname, sGoodStaffFirstName, f, sGoodstaffBirthDate, sGoodStaffPayGroup, "", sGoodStaffExternalPayrollCode, sGoodStaffEmail, sGoodStaffMobile, sGoodStaffGender, sStartDate, iFoundRow <> -1)
                     End With
                 End If
 
@@ -337,7 +337,7 @@ Partial Public Class frmImportStaff_API
 
                 If bOKToAdd Then
                     With Me.UctGridConvertedData
-                        .usrRows.Add(, True, sGoodStaffSurname, sGoodStaffFirstName, f, sGoodstaffBirthDate, sGoodStaffPayGroup, "", sGoodStaffExternalPayrollCode, sGoodStaffEmail, sGoodStaffMobile, sGoodStaffGender, sStartDate, iFoundRow <> -1)
+                        .usrRows.Add(Nothing, True, sGoodStaffSurname, sGoodStaffFirstName, f, sGoodstaffBirthDate, sGoodStaffPayGroup, "", sGoodStaffExternalPayrollCode, sGoodStaffEmail, sGoodStaffMobile, sGoodStaffGender, sStartDate, iFoundRow <> -1)
                     End With
                 End If
 

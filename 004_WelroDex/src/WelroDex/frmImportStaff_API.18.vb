@@ -93,14 +93,14 @@ Partial Public Class frmImportStaff_API
 		' An empty URL means no company-file filter. A URL containing the marker text is split on
 		' commas into several files; any other URL is treated as a single file.
 		If CompareStrings(MYOBAdvanced.URL, "", False) <> 0 Then
-			If TextContains(MYOBAdvanced.URL, StringTable.StringTable.GetMessageText(21468)) Then
+			If MYOBAdvanced.URL.Contains(StringTable.StringTable.GetMessageText(21468)) Then
 				CompanyFileUrls = CType(SplitText(MYOBAdvanced.URL, New Char() {","c}), IEnumerable(Of String)).ToList()
 			Else
 				CompanyFileUrls.Add(MYOBAdvanced.URL)
 			End If
 		End If
 
-		LastIndex = CountWrotEntries(RosterEntries) - 1
+		LastIndex = RosterEntries.Count - 1
 
 		For k As Integer = 0 To LastIndex
 
@@ -256,7 +256,7 @@ Partial Public Class frmImportStaff_API
 
 		If GarvidexSettings.MYOBBySite Then
 			' by site
-			ix = FindCompanyFileIndex(mb, siteName)
+			ix = mb.IndexOfCompanyFile(siteName)
 			If ix = -1 Then
 				ShowMessage(parentForm, GetResourceItem(248370))
 				ResolveCompanyFile = False
@@ -265,7 +265,7 @@ Partial Public Class frmImportStaff_API
 
 			CompanyFilePath = mb.CompanyFiles(ix).CompanyFile
 			If CompareStrings(CompanyFilePath, "", False) = 0 Then
-				ShowMessage(parentForm, ConcatThreeStrings(GetResourceItem(127826), BuildFullSiteName(GarvidexSettings, mb.CompanyFiles(ix).SiteName), GetResourceItem(17374)))
+				ShowMessage(parentForm, ConcatThreeStrings(GetResourceItem(127826), GarvidexSettings.GetFullSiteName(mb.CompanyFiles(ix).SiteName), GetResourceItem(17374)))
 				ResolveCompanyFile = False
 				Exit Function
 			End If
@@ -288,10 +288,10 @@ Partial Public Class frmImportStaff_API
 				Exit Function
 			End If
 
-			fx = FindCompanyFileIndex(mb, siteName)
+			fx = mb.IndexOfCompanyFile(siteName)
 			CompanyFilePath = mb.CompanyFiles(fx).CompanyFile
 			If CompanyFilePath = "" Then
-				ShowMessage(parentForm, ConcatThreeStrings(GetResourceItem(127826), BuildFullSiteName(GarvidexSettings, mb.CompanyFiles(fx).SiteName), GetResourceItem(17374)))
+				ShowMessage(parentForm, ConcatThreeStrings(GetResourceItem(127826), GarvidexSettings.GetFullSiteName(mb.CompanyFiles(fx).SiteName), GetResourceItem(17374)))
 				ResolveCompanyFile = False
 				Exit Function
 			End If
@@ -305,7 +305,7 @@ Partial Public Class frmImportStaff_API
 
 		Else
 			' by all sites company file
-			If CountCoFiles(mb.CompanyFiles) = 0 Then
+			If mb.CompanyFiles.Count = 0 Then
 				ShowMessage(parentForm, GetResourceItem(143660))
 				ResolveCompanyFile = False
 				Exit Function
@@ -342,7 +342,7 @@ Partial Public Class frmImportStaff_API
 		ElseIf IsControlVisible(pnlWizardThree) Then
 			' The combo text is upper-cased before it is compared with the headers. A match
 			' returns the wizard to the first step.
-			If _columnHeaders.Contains(CStr(ToUpperString(GetComboText(cboDataFormat)))) Then
+			If _columnHeaders.Contains(CStr(GetComboText(cboDataFormat)).ToUpper()) Then
 				ShowFirstStep()
 			Else
 				UpdateNextStepButton()

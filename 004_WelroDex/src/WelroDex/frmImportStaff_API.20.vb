@@ -16,7 +16,7 @@ Partial Public Class frmImportStaff_API
 
             ' Rows are picked by the back colour of their first cell. Matching rows are set to the
             ' checkbox state, so unchecking clears their ticks.
-            If GetCellBackColour(GetGridCellValue(UctGridConvertedData, 0, CurrentRow)) = CType(GetUpdateLabel(Me), Control).BackColor Then
+            If UctGridConvertedData(0, CurrentRow).BackColour = CType(GetUpdateLabel(Me), Control).BackColor Then
 
                 SetCellValue(UctGridConvertedData(0, CurrentRow), IsCheckBoxChecked(GetSelGreenCheckBox(Me)))
 
@@ -102,7 +102,7 @@ Partial Public Class frmImportStaff_API
             '
         End If
 
-        strError = CStr(SetKeyPayCompanyInfo(Me, PayrollCode, strMessage, Res.UseManualXeroAuth))
+        strError = CStr(KeyPay.modKeyPay.SetCompanyInfo(Me, PayrollCode, strMessage, Res.UseManualXeroAuth))
 
         Res = Nothing
 
@@ -157,7 +157,7 @@ Partial Public Class frmImportStaff_API
                 CurrentEmployee.Surname = Surname
                 CurrentEmployee.FirstName = FirstName
 
-                CurrentPayGroupIndex = modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, _StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), CurrentEmployee, False, False, False, _comodMain.IsPayroll(), False, False, False, False), False, False, False, IsPayrollActive(), LookupKey, False)
+                CurrentPayGroupIndex = modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, _StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), CurrentEmployee, False, False, False, _comodMain.IsPayroll(), False, False, False, False), False, False, False, _comodMain.IsPayroll(), LookupKey, False)
 
             End If
 

@@ -43,7 +43,7 @@ Partial Public Class frmImportStaff_API
         clListEmployees = New List(Of RosterSync.RosterUploader.RosterEntry)
 
         ' Initialization of components
-        ClearRowAddInfo(GetGridRows(UctGridConvertedData))
+        CType(GetGridRows(UctGridConvertedData), uctGrid.rowAddInfo).Clear()
         ' The pay group combo list is cleared before it is filled so that repeated runs do not add
         ' duplicate names.
         ClearStringList(CType(GetGridColumn(UctGridConvertedData, 10), uctGrid.columnInfo).ComboList.Items)
@@ -74,7 +74,7 @@ Partial Public Class frmImportStaff_API
         End If
 
         '/// start import
-        iMaxEmployees = CountOxEntries(clListEmployees) - 1
+        iMaxEmployees = clListEmployees.Count - 1
         For i = 0 To iMaxEmployees
             If clListEmployees(i).Person IsNot Nothing Then
                 ' Only entries whose status equals this resource text are imported; all others are
@@ -103,8 +103,8 @@ Partial Public Class frmImportStaff_API
                         ostaff.FirstName = sFirstname
                         ' A temporary item holding only the names lets FullName build the same
                         ' name text that IndexOfName searches for.
-                        datename = _StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), ostaff, False, False, False, IsPayrollActive(), False, False, False, False)
-                        iIndexOfExisting = modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, datename, False, False, False, IsPayrollActive(), LookupKey, False)
+                        datename = _StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), ostaff, False, False, False, _comodMain.IsPayroll(), False, False, False, False)
+                        iIndexOfExisting = modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, datename, False, False, False, _comodMain.IsPayroll(), LookupKey, False)
                     End If
 
                     If iIndexOfExisting <> -1 Then
@@ -134,7 +134,7 @@ Partial Public Class frmImportStaff_API
                         bemailmatch = False
                         bGenderMatch = oExisting.Gender = sGender
                         bemailmatch = oExisting.Email = sEmail
-                        bStartDateMatch = (Not oExisting.StartDate.Set And sStartDate = "") Or (oExisting.StartDate.Set And sStartDate = FormatDateText(oExisting.StartDate.Value))
+                        bStartDateMatch = (Not oExisting.StartDate.Set And sStartDate = "") Or (oExisting.StartDate.Set And sStartDate = CStr(oExisting.StartDate.Value))
 
                         ' A rate of zero or less counts as unknown and never causes a mismatch;
                         ' cRate is always 0 here.
@@ -158,7 +158,7 @@ Partial Public Class frmImportStaff_API
                         ' an existing staff item was found, which separates updates from new
                         ' people.
                         CType(GetGridRows(UctGridConvertedData), uctGrid.rowAddInfo).Add(Nothing, New Object() {True, sSurname, sFirstname, cRate, _
-                            If(sDateOfBirth = "", "", FormatValueText(ParseDate(sDateOfBirth), GetResourceItem(12760))), _
+                            If(sDateOfBirth = "", "", Format(ParseDate(sDateOfBirth), CStr(GetResourceItem(12760)))), _
                             sPayGroup, "", sPayrollCode, sEmail, "", sGender, sStartDate, iIndexOfExisting <> -1})
                     End If
                 End If

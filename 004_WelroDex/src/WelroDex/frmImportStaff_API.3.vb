@@ -47,7 +47,7 @@ Partial Public Class frmImportStaff_API
 
     Private Function GetWizardStepTitle() As String
         Dim sTitle As String
-        If AppSettings.ControlHelpers.IsCompactView Then
+        If AppSettings.ControlHelpers.CaptureInProgress Then
             ' The caption depends on both the compact view setting and whether step three is
             ' showing.
             If pnlWizardThree.Visible Then

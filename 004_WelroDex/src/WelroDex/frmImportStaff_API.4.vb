@@ -337,7 +337,7 @@ Namespace WelroDex
                         ' its pin code this record no longer meets that load filter.
                         SetStaffOnBoardingStatus(nokOnBoard, OnBoardingStaffInfo.eOnboardingStatus.Finalised)
 
-                        SaveStaffOnboarding(GetStaffPinCode(nokOnBoard), thisOnBoarded, OnBoardingConfig.eUpdateactions.Save)
+                        Global.OnBoardingSupport.SportalHelpers.SendStaffEmail(CStr(GetStaffPinCode(nokOnBoard)), thisOnBoarded, OnBoardingConfig.eUpdateactions.Save)
 
                         If GetCollectNok(Global.OnBoardingSupport.SportalHelpers.LoadOnBoardingConfig(sSite)) Then
                             thisContact = New ObsaTo.Core.Contact

@@ -149,7 +149,7 @@ Partial Public Class frmImportStaff_API
         pnlWizardThree.Visible = False
         lblInstruct.Text = "Upload from: Camma, Empower Pay, Guardian , Integer or Intelligent Time formatted file (xlsx)"
         btnPreviousStep.Enabled = False
-        btnNextStep.Text = GetNextStepButtonText()
+        btnNextStep.Text = GetWizardStepTitle()
 
     End Sub
 
@@ -169,7 +169,7 @@ Partial Public Class frmImportStaff_API
         pnlWizardTwo.Visible = True
         pnlWizardThree.Visible = False
         lblInstruct.Text = "Import List of Staff To BridaTo"
-        btnNextStep.Text = GetNextStepButtonText()
+        btnNextStep.Text = GetWizardStepTitle()
 
     End Sub
 
@@ -186,7 +186,7 @@ Partial Public Class frmImportStaff_API
             ' position, so inserting or reordering breaks earlier saved mappings.
             _comodFiles.LocOpts.Control.StaffImportCols = New List(Of Integer)
             _comodFiles.LocOpts.Control.StaffImportCols.Add(CInt(nudSurnameMappings.Value))
-            _comodFiles.LocOpts.Control.StaffImportCols.Add(CInt(nudEmployeeNumberMappings.Value))
+            _comodFiles.LocOpts.Control.StaffImportCols.Add(CInt(nudGivenNamesMappings.Value))
             _comodFiles.LocOpts.Control.StaffImportCols.Add(CInt(nudRateMappings.Value))
             _comodFiles.LocOpts.Control.StaffImportCols.Add(CInt(nudDobMappings.Value))
             _comodFiles.LocOpts.Control.StaffImportCols.Add(CInt(nudMiscMappings.Value))
@@ -202,7 +202,7 @@ Partial Public Class frmImportStaff_API
             ' rows.
             RefreshConvertedData()
             ValidateConvertedData()
-            btnNextStep.Text = GetNextStepButtonText()
+            btnNextStep.Text = GetWizardStepTitle()
         End If
 
     End Sub

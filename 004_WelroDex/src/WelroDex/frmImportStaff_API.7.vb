@@ -28,7 +28,7 @@ Partial Public Class frmImportStaff_API
                     ' Rows are split only by the back colour of their first cell. A row counts as
                     ' register when that colour equals the register label's back colour, so
                     ' changing either colour changes the counts.
-                    If GetCellBackColour(UctGridConvertedData(0, iRow)) = GetControlBackColor(GetRegisterLabel(Me)) Then
+                    If UctGridConvertedData(0, iRow).BackColour = GetControlBackColor(GetRegisterLabel(Me)) Then
                         lRegisterCount += 1
                     Else
                         lOtherCount += 1
@@ -69,7 +69,7 @@ Partial Public Class frmImportStaff_API
                 lblInstruct.Text = StringTable.StringTable.GetMessageText(348620)
                 ImportStaffFromXero()
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = StringTable.StringTable.GetMessageText(149172) Then
@@ -88,7 +88,7 @@ Partial Public Class frmImportStaff_API
                     ImportStaff2()
                 End If
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = CStr(GetResourceItem(333084)) Then
@@ -99,7 +99,7 @@ Partial Public Class frmImportStaff_API
                 lblInstruct.Text = StringTable.StringTable.GetMessageText(348620)
                 ImportStaffRecords()
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = CStr(GetResourceItem(348330)) Then
@@ -110,7 +110,7 @@ Partial Public Class frmImportStaff_API
                 lblInstruct.Text = StringTable.StringTable.GetMessageText(348620)
                 ImportStaffRows2()
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = StringTable.StringTable.GetMessageText(333100) Then
@@ -130,7 +130,7 @@ Partial Public Class frmImportStaff_API
                         ImportStaffIntoGrid()
                 End Select
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = StringTable.StringTable.GetMessageText(142402) Then
@@ -139,9 +139,9 @@ Partial Public Class frmImportStaff_API
                 pnlWizardTwo.Visible = False
                 pnlWizardThree.Visible = True
                 lblInstruct.Text = CStr(GetResourceItem(348620))
-                ImportStaff3()
+                ImportSelectedStaff()
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = CStr(GetResourceItem(144984)) Then
@@ -152,7 +152,7 @@ Partial Public Class frmImportStaff_API
                 lblInstruct.Text = CStr(GetResourceItem(348620))
                 ImportStaffFromPayroll()
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = CStr(GetResourceItem(348404)) Then
@@ -163,7 +163,7 @@ Partial Public Class frmImportStaff_API
                 lblInstruct.Text = CStr(GetResourceItem(348620))
                 SyncGridRows()
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             ElseIf cboDataFormat.Text = CStr(GetResourceItem(348450)) Then
@@ -172,9 +172,9 @@ Partial Public Class frmImportStaff_API
                 pnlWizardTwo.Visible = False
                 pnlWizardThree.Visible = True
                 lblInstruct.Text = StringTable.StringTable.GetMessageText(348620)
-                ImportStaff4()
+                PopulateGrid()
                 ValidateConvertedData()
-                btnNextStep.Text = GetNextButtonCaption()
+                btnNextStep.Text = GetWizardStepTitle()
                 btnPreviousStep.Enabled = True
 
             Else
@@ -201,7 +201,7 @@ Partial Public Class frmImportStaff_API
             SetGridAutoResizeColumns(UctGridConvertedData, False)
             ' Column widths are set by hand after auto-resize is turned off. Each column gets the
             ' larger of its header width and its widest cell.
-            For iClmn = 0 To GetGridColumns(UctGridConvertedData).Count - 1
+            For iClmn = 0 To UctGridConvertedData.usrColumns.Count - 1
                 ' 15 pixels of padding are added, so a header measuring 80 gives a width of 95.
                 lClmnWidth = _comodMain.measureStringWidth(CStr(GetColumnHeaderText(UctGridConvertedData.usrColumns(iClmn))), UctGridConvertedData.Font) + 15
                 For iRow = 0 To GetGridRows(UctGridConvertedData).Count - 1

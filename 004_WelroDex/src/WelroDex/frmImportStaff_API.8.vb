@@ -65,7 +65,7 @@ Partial Public Class frmImportStaff_API
 
             ' Clears the earlier results and refills column 10's dropdown from PayGroupNames, so
             ' running the import again does not stack rows or list entries.
-            ClearRowAddInfo(GetGridRows(UctGridConvertedData))
+            CType(GetGridRows(UctGridConvertedData), uctGrid.rowAddInfo).Clear()
             ClearStringList(GetColumnComboList(UctGridConvertedData.usrColumns(10)).Items)
             GetColumnComboList(UctGridConvertedData.usrColumns(10)).Populate(PayGroupNames)
 
@@ -112,7 +112,7 @@ Partial Public Class frmImportStaff_API
                         tmpStaffListItem = New ObsaTo.Core.StaffListItem
                         tmpStaffListItem.Surname = lstStaffFromXero(intRow).LastName
                         tmpStaffListItem.FirstName = lstStaffFromXero(intRow).FirstName
-                        intXero_Index = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), tmpStaffListItem, False, False, UsingXero(RunningParallel), IsPayrollActive(), False, False, False, False), False, False, UsingXero(RunningParallel), IsPayroll(), LookupKey, False)
+                        intXero_Index = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), tmpStaffListItem, False, False, UsingXero(RunningParallel), _comodMain.IsPayroll(), False, False, False, False), False, False, UsingXero(RunningParallel), IsPayroll(), LookupKey, False)
                     End If
 
                     ' The pay group comes from the record found by payroll code or by name. The
@@ -187,7 +187,7 @@ Partial Public Class frmImportStaff_API
                     ' Progress is taken before the row counts, so it never reaches 100. With 4
                     ' employees it shows 0, 25, 50 and 75. With an empty list the loop does not
                     ' run and nothing is divided.
-                    SetProgressValue(GetXeroPictureBox(Me), CInt(intRow / lstStaffFromXero.Count * 100))
+                    SetProgressValue(pbrXero, CInt(intRow / lstStaffFromXero.Count * 100))
 
                 Next
 
@@ -331,7 +331,7 @@ Partial Public Class frmImportStaff_API
                                     apiStaffListItem = New ObsaTo.Core.StaffListItem
                                     apiStaffListItem.Surname = LastName
                                     apiStaffListItem.FirstName = FirstName
-                                    intMatchIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), apiStaffListItem, False, False, UsingXero(RunningParallel), IsPayrollActive(), False, False, False, False), False, False, UsingXero(RunningParallel), IsPayroll(), LookupKey, False)
+                                    intMatchIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(GetCurrentUsername(), apiStaffListItem, False, False, UsingXero(RunningParallel), _comodMain.IsPayroll(), False, False, False, False), False, False, UsingXero(RunningParallel), IsPayroll(), LookupKey, False)
                                 Else
                                     intMatchIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(_staffList, LookupKey, PayrollCode, False, False, False)
                                 End If

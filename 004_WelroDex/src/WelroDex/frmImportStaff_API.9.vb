@@ -97,13 +97,13 @@ Namespace WelroDex
                 tmpInteger = -1
 
                 ' Find the matching staff record
-                If rbPayrollCode.Checked Then
+                If rdoPayrollCode.Checked Then
                     tmpInteger = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(_staffList, LookupKey, tmpExternalId, False, False, False)
                 Else
                     tmpStaff = New clStaff.Entry
                     tmpStaff.Surname = CStr(EmpDetails.Keys(tmpStaffRow).LastName)
                     tmpStaff.FirstName = CStr(EmpDetails.Keys(tmpStaffRow).FirstName)
-                    tmpInteger = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, tmpStaff.FullName(False, False, False, False), False, False, False, IsPayrollActive(), LookupKey, False)
+                    tmpInteger = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfName(GetCurrentUsername(), _staffList, tmpStaff.FullName(False, False, False, False), False, False, False, _comodMain.IsPayroll(), LookupKey, False)
                 End If
 
                 If tmpInteger <> -1 Then
@@ -154,7 +154,7 @@ Namespace WelroDex
                         tmpEmail = CStr(EmpDetails.Keys(tmpStaffRow).Addresses(0).Email)
                     End If
 
-                    UctGridConvertedData.rowAddInfo.Add(Nothing,
+                    UctGridConvertedData.usrRows.Add(Nothing,
                                         New Object() {True, EmpDetails.Keys(tmpStaffRow).LastName, EmpDetails.Keys(tmpStaffRow).FirstName, EmpDetails.Values(tmpStaffRow).Wage.HourlyRate,
                                         tmpDateStr, tmpPayGroup, "",
                                         tmpExternalId, tmpEmail, tmpMobile,
@@ -224,7 +224,7 @@ Namespace WelroDex
                     userLevelChanges = userLevelChanges Or (tmpStaffItem.MobileNo = "" AndAlso tmpStaffItem.MobileNo <> tmpMobile)
 
                     If userLevelChanges Then
-                        UctGridConvertedData.rowAddInfo.Add(Nothing,
+                        UctGridConvertedData.usrRows.Add(Nothing,
                                             New Object() {True, EmpDetails.Keys(tmpStaffRow).LastName, EmpDetails.Keys(tmpStaffRow).FirstName, tmpRate,
                                             tmpDateStr, tmpPayGroup, "",
                                             "", tmpEmail2, tmpMobile,

@@ -200,7 +200,10 @@ Partial Public Class frmImportStaff_API
     End Function
 
     Friend Shared Function GetConvertedDataGrid(ByVal target As Object) As Object
-        Return DirectCast(target, frmImportStaff_API).ConvertedDataGrid
+        ' ConvertedDataGrid is set only by the new-look form, which swaps in its own control; the classic
+        ' form keeps the designer's UctGridConvertedData.
+        Dim form As frmImportStaff_API = DirectCast(target, frmImportStaff_API)
+        Return If(form.ConvertedDataGrid IsNot Nothing, CObj(form.ConvertedDataGrid), form.UctGridConvertedData)
     End Function
 
     Friend Shared Function GetFileToImportBrowseButton(ByVal target As Object) As Object
@@ -208,15 +211,21 @@ Partial Public Class frmImportStaff_API
     End Function
 
     Friend Shared Function GetFileToImportLabel(ByVal target As Object) As Object
-        Return DirectCast(target, frmImportStaff_API).FileToImportLabel
+        ' FileToImportLabel is set only by the new-look form, which swaps in its own control; the classic
+        ' form keeps the designer's lblFileToImport.
+        Dim form As frmImportStaff_API = DirectCast(target, frmImportStaff_API)
+        Return If(form.FileToImportLabel IsNot Nothing, CObj(form.FileToImportLabel), form.lblFileToImport)
     End Function
 
     Friend Shared Function GetMyobPassword(ByVal target As Object) As Object
-        Return DirectCast(target, clGlobalSettings.MyobSettings).MyMYOBPassword
+        Return Global.WelroDex._comodMain.GetMyMYOBPasswordForPayrollSystem(DirectCast(target, clGlobalSettings.MyobSettings))
     End Function
 
     Friend Shared Function GetPayrollCodeRadio(ByVal target As Object) As Object
-        Return DirectCast(target, frmImportStaff_API).PayrollCodeRadio
+        ' PayrollCodeRadio is set only by the new-look form, which swaps in its own control; the classic
+        ' form keeps the designer's rdoPayrollCode.
+        Dim form As frmImportStaff_API = DirectCast(target, frmImportStaff_API)
+        Return If(form.PayrollCodeRadio IsNot Nothing, CObj(form.PayrollCodeRadio), form.rdoPayrollCode)
     End Function
 
     Friend Shared Function GetRegisterLabel(ByVal target As Object) As Object
@@ -232,7 +241,10 @@ Partial Public Class frmImportStaff_API
     End Function
 
     Friend Shared Function GetSpaceDelimitationRadio(ByVal target As Object) As Object
-        Return DirectCast(target, frmImportStaff_API).SpaceDelimitationRadio
+        ' SpaceDelimitationRadio is set only by the new-look form, which swaps in its own control; the classic
+        ' form keeps the designer's rdoSpaceDelimitation.
+        Dim form As frmImportStaff_API = DirectCast(target, frmImportStaff_API)
+        Return If(form.SpaceDelimitationRadio IsNot Nothing, CObj(form.SpaceDelimitationRadio), form.rdoSpaceDelimitation)
     End Function
 
     Friend Shared Function GetStaffMobileNumber(ByVal target As Object) As Object
@@ -248,7 +260,10 @@ Partial Public Class frmImportStaff_API
     End Function
 
     Friend Shared Function GetUpdateLabel(ByVal target As Object) As Object
-        Return DirectCast(target, frmImportStaff_API).UpdateLabel
+        ' UpdateLabel is set only by the new-look form, which swaps in its own control; the classic
+        ' form keeps the designer's lblUpdate.
+        Dim form As frmImportStaff_API = DirectCast(target, frmImportStaff_API)
+        Return If(form.UpdateLabel IsNot Nothing, CObj(form.UpdateLabel), form.lblUpdate)
     End Function
 
     Friend Shared Function IsControlVisible(ByVal target As Object) As Boolean
@@ -296,15 +311,39 @@ Partial Public Class frmImportStaff_API
     End Function
 
     Friend Shared Function GetPayrollPassword(ByVal settings As Object) As Object
-        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).Password
+        Return Global.WelroDex._comodMain.GetPasswordForPayrollSystem(DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings))
     End Function
 
     Friend Shared Function GetPayrollUserId(ByVal settings As Object) As Object
-        Return DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings).UserID
+        Return Global.WelroDex._comodMain.GetUserIdForPayrollSystem(DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings))
     End Function
 
     Friend Shared Function GetSiteIndex(ByVal sites As Object, ByVal siteName As Object) As Integer
         Return DirectCast(sites, Global.WelroDex.clGarviDexSettings.clSites).IndexOf(CStr(siteName))
     End Function
+
+    Friend Shared Function GetMyobEmailAddress(ByVal settings As Object) As Object
+        Return Global.WelroDex._comodMain.GetMyMYOBEmailForPayrollSystem(DirectCast(settings, Global.WelroDex.clGlobalSettings.MyobSettings))
+    End Function
+
+    Friend Shared Sub SetGridAdvancedOptions(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, uctGrid).usrAdvanced = CStr(value)
+    End Sub
+
+    Friend Shared Sub SetGridAllowRowDrag(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid).usrAllowRowDrag = value
+    End Sub
+
+    Friend Shared Sub SetGridColumnHeaderHeight(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, uctGrid).usrColHeaderHeight = value
+    End Sub
+
+    Friend Shared Sub SetGridFrozenColumnCount(ByVal target As Object, ByVal value As Integer)
+        DirectCast(target, uctGrid).usrFrozenColumnCount = value
+    End Sub
+
+    Friend Shared Sub SetGridIncludeCommas(ByVal target As Object, ByVal value As Boolean)
+        DirectCast(target, uctGrid).usrIncludeCommasInNumericValues = value
+    End Sub
 End Class
 End Namespace

@@ -9,7 +9,7 @@ Partial Public Class frmLeave
 
         Dim glastrow As Int32
         ' Sites not using Sportal leave the approve and decline buttons untouched.
-        If Not IsSportalSiteUsing(GetSportalSiteCode()) Then
+        If Not modSportal.SiteUsingPortal(GetSportalSiteCode()) Then
             Exit Sub
         End If
 
@@ -66,7 +66,7 @@ Partial Public Class frmLeave
         Me.Left = PageCount
         AddLeaveForm()
         CheckandDisableSportButtons()
-        SetControlVisible(GetBtnBlockSportalDates(Me), IsSportalSiteLive(GetSportalSiteCode()))
+        SetControlVisible(GetBtnBlockSportalDates(Me), modSportal.SitePortalIsLive(GetSportalSiteCode()))
 
     End Sub
 
@@ -187,9 +187,9 @@ Partial Public Class frmLeave
                                     lLeaveDates(idate).Add(completeName)
                                     sStaffName = App.RosterHelpers.CurrentStaff(it).FirstName & CStr(LookupObjectByIndex(4832)) & App.RosterHelpers.CurrentStaff(it).Surname
                                     strLeaveCode = ""
-                                    lWeekDay = GetDayIndexFromDate(idate)
+                                    lWeekDay = _comodMain.GetGarviDexDayIndexFromDate(idate)
                                     lPeriod = New clPeriod(New clTime(0), New clTime(1440))
-                                    strLeaveCode = CStr(CheckAvailability(_comodFiles.Avail, idate, lWeekDay, lPeriod, completeName, sStaffName))
+                                    strLeaveCode = _comodFiles.Avail.Available(idate, lWeekDay, lPeriod, completeName, sStaffName)
 
                                     If strLeaveCode <> "" Then
                                         daysDiff = idate.Subtract(_calMain._StartDate)
@@ -226,11 +226,11 @@ Partial Public Class frmLeave
         Catch objEx As Exception
             ' Any error stops the rebuild part way. The partial counts gathered so far are still
             ' pushed to the calendar below.
-            MessageBox.modMessageBox.Show(Me, CStr(ExceptionToText(objEx)), StringTable.StringTable.GetMessageText(5122), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.modMessageBox.Show(Me, objEx.Message, StringTable.StringTable.GetMessageText(5122), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         _calMain._SetCountOfOnLeave(DayLeaveCounts)
-        SetStaffNamesOnLeave(_calMain, ColumnLists)
+        _calMain._setStaffNamesOnLeave(ColumnLists)
 
     End Sub
 

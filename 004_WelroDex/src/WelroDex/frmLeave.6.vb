@@ -11,7 +11,7 @@ Partial Public Class frmLeave
 
     Private Sub LoadRequests(ByVal sender As Object, ByVal e As EventArgs)
 
-        If Not IsSportalSiteUsing(GetSportalSiteCode()) Then
+        If Not modSportal.SiteUsingPortal(GetSportalSiteCode()) Then
             Exit Sub
         End If
 

@@ -55,7 +55,7 @@ Partial Public Class frmLeave
                 grid.Item(row, "CtrSent") = grid.Item(row, "CtrSent").ToString.Replace(StringTable.StringTable.GetMessageText(12504), StringTable.StringTable.GetMessageText(12150))
                 grid.Item(row, "CtrSent") = grid.Item(row, "CtrSent").ToString.Replace(StringTable.StringTable.GetMessageText(770396), StringTable.StringTable.GetMessageText(12150))
                 grid.Item(row, "CtrSent") = grid.Item(row, "CtrSent").ToString.Replace(StringTable.StringTable.GetMessageText(70422), StringTable.StringTable.GetMessageText(12150))
-                grid.Item(row, "CtrSent") = StripHtmlTags(grid.Item(row, "CtrSent").ToString)
+                grid.Item(row, "CtrSent") = modSportal.StripTags(grid.Item(row, "CtrSent").ToString)
 
                 grid.SetCellStyle(row, grid.Cols("ctrsent").Index, grid.Styles("intakedate"))
                 grid.SetCellStyle(row, grid.Cols(StringTable.StringTable.GetMessageText(272256)).Index, grid.Styles("intakedate"))

@@ -12,7 +12,7 @@ Partial Public Class frmLeave
     Public Sub LoadLeaveDates(ByVal Staff As clStaff, ByVal FormObj As Form, ByVal ForYear As String, ByVal LockFile As Boolean)
         _comodMain.LoadLeaveDates(Staff, FormObj, ForYear, LockFile, True)
         ' The requests tab is kept only when the site is live.
-        If IsSportalSiteLive(GetSportalSiteCode()) Then
+        If modSportal.SitePortalIsLive(GetSportalSiteCode()) Then
             LoadRequestsGrid()
         Else
             TabControl1.TabPages.Remove(tpRequests)
@@ -99,7 +99,7 @@ Partial Public Class frmLeave
         Next CurrentRow
 
         If RowCount < 0 Then
-            RowCount = GetLeaveCountLimit(GetSportalSiteCode())
+            RowCount = modSportal.Get_LeaveCountLimit(GetSportalSiteCode())
             btnShowCollisions.Visible = (RowCount > 0)
 
             If dtRequests Is Nothing = False AndAlso dtRequests.Rows.Count > 0 Then
@@ -149,10 +149,10 @@ Partial Public Class frmLeave
                 End If
             Next RowIndex
 
-            Call FormatGridAsLeaveRequestGrid(grdRequests, dtRequests)
-            Call FormatGridAsLeaveRequestGrid(Me.GetNewLookBookedLeaveRequestsGrid(), dtOtherRequests)
+            Call LoadLeaveGrid(grdRequests, dtRequests)
+            Call LoadLeaveGrid(Me.GetNewLookBookedLeaveRequestsGrid(), dtOtherRequests)
         Else
-            Call FormatGridAsLeaveRequestGrid(grdRequests, dtRequests)
+            Call LoadLeaveGrid(grdRequests, dtRequests)
         End If
 
         If dtRequests Is Nothing = False AndAlso dtRequests.Rows.Count > 0 Then

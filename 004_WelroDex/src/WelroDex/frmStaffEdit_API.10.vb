@@ -307,7 +307,7 @@ Partial Public Class frmStaffEdit_API
         ' This repeats the not-terminated test from the store block, because that value is only
         ' computed when a store is required.
         If Not chkTerminate(False) OrElse CDate(dtpTerminate.Value.ToShortDateString()) >= CDate(Now.ToShortDateString()) Then
-            sError = CStr(CheckUpdateAllowed(mfrmParent, cboStore.Text, sName, Not mbForEdit))
+            sError = CStr(mfrmParent.ExtCheckUpdateOK(cboStore.Text, sName, Not mbForEdit))
             If sError <> "" Then
                 MessageBoxCompat.ShowMessage(Me, sError, MsgBoxStyle.Exclamation, Nothing)
                 txtFirstName.Focus()
@@ -316,14 +316,14 @@ Partial Public Class frmStaffEdit_API
             End If
         End If
 
-        iPayGroup = FindPayGroupIndex(mpayUse, cboPayGroup.Text)
+        iPayGroup = mpayUse.IndexOfGroup(cboPayGroup.Text)
         If mbHrsPerReq AndAlso updHours.Value = 0 Then
             sPeriod = StringTable.StringTable.GetMessageText(125882)
             ' Weekly salary groups use text 125904. Fortnightly salary groups keep the default
             ' text, and any other group or no group keeps it only when timesheets are fortnightly.
-            If iPayGroup <> -1 AndAlso IsWeeklySalaryGroup(mpayUse.Groups(iPayGroup)) Then
+            If iPayGroup <> -1 AndAlso mpayUse.Groups(iPayGroup).UsesWeeklySalary() Then
                 sPeriod = CStr(ResolveControlIndex(125904))
-            ElseIf iPayGroup = -1 OrElse Not IsFortnightlySalaryGroup(mpayUse.Groups(iPayGroup)) Then
+            ElseIf iPayGroup = -1 OrElse Not mpayUse.Groups(iPayGroup).UsesFortnightlySalary() Then
                 If Not _comodFiles.GarviDex.FortnightlyTimesheet Then
                     sPeriod = CStr(ResolveControlIndex(125904))
                 End If
@@ -408,7 +408,7 @@ Partial Public Class frmStaffEdit_API
                     sUsageText = ""
                     For iUsage = 0 To oUsage.Count - 1
                         oUsageItem = oUsage(iUsage)
-                        sUsageText = sUsageText & CStr(ResolveControlIndex(4824)) & CStr(FullSiteName(_comodFiles.GarviDex, oUsageItem.SiteName))
+                        sUsageText = sUsageText & CStr(ResolveControlIndex(4824)) & CStr(_comodFiles.GarviDex.GetFullSiteName(oUsageItem.SiteName))
                         ' Each site lists only the dates it has: paysheet dates when there are no
                         ' timesheets, timesheet dates when there are no paysheets, and both
                         ' otherwise.

@@ -20,7 +20,7 @@ Partial Public Class frmStaffEdit_API
             Return False
         End If
 
-        If Not HasErrorFocus(Me) Then
+        If Not ErrorFocus() Then
             Return False
         End If
 
@@ -132,7 +132,7 @@ Partial Public Class frmStaffEdit_API
                 If Not mbForEdit Then
                     ReadLocOpts(Me, "", "")
                     LocOpts.Control.LastSiteStaffMemberWasCreatedIn = CType(cboStore.SelectedKey, SiteDetail).SiteName
-                    SaveWindowLayout(Me)
+                    _comodSerialise.WriteLocOpts(Me)
                 End If
 
             ElseIf mbForEdit Then
@@ -175,7 +175,7 @@ Partial Public Class frmStaffEdit_API
                 ' half, so 76 entered becomes 38. A pay group that is not found (-1) falls through
                 ' to the fortnightly check.
                 Dim iGroup As Integer = mpayUse.IndexOfGroup(cboPayGroup.Text)
-                If iGroup <> -1 AndAlso (IsWeeklySalaryGroup(mpayUse.Groups(iGroup)) OrElse IsFortnightlySalaryGroup(mpayUse.Groups(iGroup))) Then
+                If iGroup <> -1 AndAlso (mpayUse.Groups(iGroup).UsesWeeklySalary() OrElse mpayUse.Groups(iGroup).UsesFortnightlySalary()) Then
                     .FixedHours = CSng(updHours.Value)
                 ElseIf GarviDex.FortnightlyTimesheet Then
                     .FixedHours = CSng(updHours.Value / 2)
@@ -202,7 +202,7 @@ Partial Public Class frmStaffEdit_API
             .TerminationDate.Value = dtpTerminate.Value
             .StartDate.Set = CStr(dteStart.Value) <> ""
 
-            If GetHelperFlag() Then
+            If RosterRules2.StaffRosterHelpers.UsesLocations() Then
                 Dim colLocNames As New APIUnorderedUniqueList(Of String)
                 For iLoc As Integer = 0 To lvwLocations.CheckedItems.Count - 1
                     colLocNames.Add(lvwLocations.CheckedItems(iLoc).Tag)
@@ -494,7 +494,7 @@ Partial Public Class frmStaffEdit_API
         If Not mbOnboardingFailed Then
             PersistStaffDetail(mStaffDetailToChange)
 
-            If WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.Write(Me, _siteKey, mbOnboarding, mStaffMemberOrig, mStaffMemberToChange, IsPayrollOrHRAllowed(Access), mStaffDetailOrig, mStaffDetailToChange, mNoteOrig, mNoteToChange, True) = False Then
+            If WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.Write(Me, _siteKey, mbOnboarding, mStaffMemberOrig, mStaffMemberToChange, Access.AllowedPayrollOrHR(), mStaffDetailOrig, mStaffDetailToChange, mNoteOrig, mNoteToChange, True) = False Then
                 Return False
             End If
         End If
@@ -502,7 +502,7 @@ Partial Public Class frmStaffEdit_API
         ' A portal sync starts only when the name, email or mobile-clock access changed. It runs
         ' on a background thread so the save does not wait and the thread does not keep the
         ' process alive.
-        If IsSitePortalLive(_siteKey) Then
+        If modSportal.SitePortalIsLive(_siteKey) Then
             If sFirstName <> mStaffMemberToChange.FirstName OrElse sSurname <> mStaffMemberToChange.Surname OrElse sEmail <> mStaffMemberToChange.Email OrElse mStaffMemberOrig.AllowMobileClock <> mStaffMemberToChange.AllowMobileClock Then
                 Dim thrPortal As New System.Threading.Thread(AddressOf UpdatePortalStaff)
                 thrPortal.IsBackground = True

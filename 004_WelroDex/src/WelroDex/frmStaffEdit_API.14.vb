@@ -34,7 +34,7 @@ Partial Public Class frmStaffEdit_API
 
         ' The store's selected key is used when present; otherwise the session username stands in.
         ' A Nothing result means no onboarding document could be built.
-        If Me.BuildOnboardingText(CStr(If(Me.cboStore.SelectedKey, Cloud.Session.modSession.Username))) Is Nothing Then
+        If OnBoardingSupport.SportalHelpers.LoadOnBoardingConfig(CStr(If(Me.cboStore.SelectedKey, Cloud.Session.modSession.Username))) Is Nothing Then
             If Not SilentMode Then
                 Call MessageDialogs.MessageBoxCompat.ShowMessage(Me, "At least one onboarding document required", MsgBoxStyle.OkOnly, Nothing)
             End If
@@ -129,7 +129,7 @@ Partial Public Class frmStaffEdit_API
             psite = DirectCast(Me.cboStore.SelectedKey, SiteDetail).MainSiteName
         End If
 
-        ppay = Me.FindPayGroupIndex(Me.mpayUse, Me.cboPayGroup.Text)
+        ppay = Me.mpayUse.IndexOfGroup(Me.cboPayGroup.Text)
 
         sl = New ObsaTo.Core.StaffList
         sl.Items.Add(Me.mStaffMemberToChange)
@@ -141,7 +141,7 @@ Partial Public Class frmStaffEdit_API
 
         oAcc = Nothing
         ' When pacc is -1, oAcc stays Nothing and the editor opens without an existing accrual.
-        pacc = Me.FindAccrualIndex(Me.mpayUse.Groups(ppay), Me.lvwAccruals.SelectedItems(0).Text)
+        pacc = Me.mpayUse.Groups(ppay).IndexOfAccrual(Me.lvwAccruals.SelectedItems(0).Text)
         If pacc <> -1 Then
             oAcc = Me.mpayUse.Groups(ppay).Accruals(pacc)
         End If

@@ -27,7 +27,7 @@ Partial Public Class frmStaffEdit_API
         ' total. btnManualHours.Tag must hold a HoursTotal.
         SetControlEnabled(GetUpdHours(Me), Not chkManualHours(False))
         If chkManualHours(False) Then
-            DirectCast(GetUpdHours(Me), NumericUpDown).Value = CDec(GetTotalHours(DirectCast(btnManualHours.Tag, HoursTotal)))
+            DirectCast(GetUpdHours(Me), NumericUpDown).Value = CDec(DirectCast(btnManualHours.Tag, HoursTotal).TotalHours())
         End If
 
 
@@ -42,7 +42,7 @@ Partial Public Class frmStaffEdit_API
         ' A cancelled dialog leaves both the stored hours and the hours box unchanged.
         If Not frmManHrs.retCancelled Then
             btnManualHours.Tag = New HoursTotal(frmManHrs.retMinutes)
-            SetNumericValue(GetUpdHours(Me), CDec(GetTotalHours(DirectCast(btnManualHours.Tag, HoursTotal))))
+            SetNumericValue(GetUpdHours(Me), CDec(DirectCast(btnManualHours.Tag, HoursTotal).TotalHours()))
         End If
 
 
@@ -143,7 +143,7 @@ Partial Public Class frmStaffEdit_API
                 Exit Sub
             End If
             _comodFiles.LocOpts.MyEmailAddress = sFrom
-            SaveWindowLayout(Me)
+            _comodSerialise.WriteLocOpts(Me)
         End If
 
         emailAddress = DirectCast(GetTxtEmail(Me), TextBox).Text

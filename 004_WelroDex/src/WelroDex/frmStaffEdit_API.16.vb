@@ -22,9 +22,9 @@ Partial Public Class frmStaffEdit_API
         If dteStart.Value <> "" Then StartDate = CDate(dteStart.Value)
         Dim StfLst As New StaffList
         StfLst.Items.Add(mStaffMemberToChange)
-        Prt.Sections.Add(AccrualReports.AccrualComparers.BuildEmployeeSection2(Me, StfLst.Items(0), StartDate, CDate(mDate2.Value), "", Site, mOrig.PayGroup, mOrig.Code, MemName, ""))
+        Prt.Sections.Add(AccrualReports.AccrualComparers.BuildEmployeeSection2(Me, StfLst.Items(0), StartDate, CDate(dteAccrueAsAt.Value), "", Site, mOrig.PayGroup, mOrig.Code, MemName, ""))
         If Prt.Sections(0) IsNot Nothing AndAlso Prt.Sections.Count > 0 Then
-            Dim Title As String = "Staff Member Edit Log: " & Format(mDate2.Value, "d MMMM, yyyy")
+            Dim Title As String = "Staff Member Edit Log: " & Format(CDate(dteAccrueAsAt.Value), "d MMMM, yyyy")
             Dim Defaults As New CustomisedAward
             Dim rptViewer As New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(310908), StringTable.StringTable.GetMessageText(310908), Title, Prt, Defaults)
             rptViewer.ShowDialog(Me)
@@ -38,26 +38,26 @@ Partial Public Class frmStaffEdit_API
     End Sub
 
     Private Sub RefreshAutoAdjustState(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If cmbPayLevel.Text = StringTable.StringTable.GetMessageText(422186) Then
-            cmbPayLevel.Enabled = True
+        If cboPayLevelAutoAdjust.Text = StringTable.StringTable.GetMessageText(422186) Then
+            cboPayLevel.Enabled = True
         ElseIf dtePayLevelAutoAdjustDate.Value = "" OrElse CDate(dtePayLevelAutoAdjustDate.Value) > Now.Date Then
-            cmbPayLevel.Enabled = True
+            cboPayLevel.Enabled = True
         Else
             ' Once the adjust date is reached the level is chosen automatically, so the user
             ' cannot override it.
-            cmbPayLevel.Enabled = False
+            cboPayLevel.Enabled = False
             SelectPayLevelAdjustment()
         End If
     End Sub
 
     Private Sub SelectPayLevelAdjustment()
         Dim X As Integer
-        If cmbPayLevel.SelectedItem Is Nothing Then Exit Sub
+        If cboPayLevelAutoAdjust.SelectedItem Is Nothing Then Exit Sub
         Dim ttlDate As Date = Now.Date
         ' Only reached when the auto-adjust date is non-empty and not in the future, so CDate has
         ' a date to convert.
         Dim AdjustFrom As Date = CDate(dtePayLevelAutoAdjustDate.Value)
-        Dim CurrItem As CustomComboBoxItem = cmbPayLevel.SelectedItem
+        Dim CurrItem As CustomComboBoxItem = cboPayLevelAutoAdjust.SelectedItem
         Dim PayLevelId As Integer = _comodFiles.PayLevelAutoAdjust.IndexOf(CurrItem.QCode)
         ' A pay level with no auto-adjust rule leaves the selection unchanged.
         If PayLevelId = -1 Then Exit Sub
@@ -66,14 +66,14 @@ Partial Public Class frmStaffEdit_API
             ' Entries are walked from last to first and the first one whose months have elapsed
             ' wins, e.g. adjust date 1 Jan with MonthToChange 6 applies from 1 Jul.
             If ttlDate >= AdjustFrom.AddMonths(_comodFiles.PayLevelAutoAdjust(PayLevelId).Entries(X).MonthToChange) Then
-                cmbPayLevel.SelectedItem = _comodFiles.PayLevelAutoAdjust(PayLevelId).Entries(X).SetTo
+                cboPayLevel.SelectedItem = _comodFiles.PayLevelAutoAdjust(PayLevelId).Entries(X).SetTo
                 SelectMade = True
                 Exit For
             End If
         Next
         ' When no entry's months have passed yet, the combo falls back to the base pay level for
         ' this adjustment.
-        If Not SelectMade Then cmbPayLevel.SelectedItem = _comodFiles.PayLevelAutoAdjust(PayLevelId).PayLevel
+        If Not SelectMade Then cboPayLevel.SelectedItem = _comodFiles.PayLevelAutoAdjust(PayLevelId).PayLevel
     End Sub
 
     Public Sub EnableChildControls(ByRef Parent As Control, ByVal ParamArray DoNotDisable() As Control)
@@ -139,9 +139,10 @@ Partial Public Class frmStaffEdit_API
     Private Sub WireUpComboBoxDropDown(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Skipped in the designer so no handlers are attached there.
         If Me.DesignMode Then Exit Sub
-        AddHandler cmbPayLevel.SaveNow, AddressOf cmbPayLevel_SaveNow22
-        ' The same handler runs on DropDown, so the width is recalculated before each opening.
-        AddHandler cmbPayLevel.DropDown, AddressOf cmbPayLevel_SaveNow22
+        AddHandler cboPayLevel.DropDown, AddressOf cmbPayLevel_SaveNow22
+        ' Both pay level combos share the handler, so each list is widened before it opens
+        ' (DetachDropDownHandlers removes it from the same two).
+        AddHandler cboPayLevelAutoAdjust.DropDown, AddressOf cmbPayLevel_SaveNow22
     End Sub
 
     Private Sub cmbPayLevel_SaveNow22(ByVal sender As System.Object, ByVal e As System.EventArgs)

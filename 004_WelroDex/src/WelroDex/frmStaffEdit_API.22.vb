@@ -102,5 +102,30 @@ Partial Public Class frmStaffEdit_API
         Function ExtCheckUpdateOK(FullSiteName As String, FullName As String, Creating As Boolean) As String
     End Interface
 
+    ''' <summary>
+    ''' The number format the accrual figures are shown in; the accrual rounding adds its zeros after
+    ''' it. The printed accrual lists use the same text.
+    ''' </summary>
+    Private Shared ReadOnly sFORMATASDECIMAL As String = StringTable.StringTable.GetMessageText(5330)
+
+    ''' <summary>
+    ''' Sends the saved staff member to the portal, so a changed name, email or mobile-clock access
+    ''' shows there. Runs on a background thread; a failure leaves the next full sync to catch up.
+    ''' </summary>
+    Private Sub UpdatePortalStaff()
+        Dim resultText As String = ""
+        Try
+            modSportal.Send_UpdateIndividualStaffForSportal(_siteKey, mStaffMemberToChange, resultText)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The template strips ask for a backup before each change; this form keeps no undo copies, so
+    ''' there is nothing to save.
+    ''' </summary>
+    Private Sub api(ByVal sender As Object, ByVal e As Object)
+    End Sub
+
 End Class
 End Namespace

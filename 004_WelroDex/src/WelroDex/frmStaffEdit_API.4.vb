@@ -71,8 +71,8 @@ Partial Public Class frmStaffEdit_API
         Dim oFocusStyle As Object
         Dim iGridRow As Integer
 
-        ' When IsComponentReady returns True the load stops and nothing below runs.
-        If IsComponentReady(Me) Then
+        ' In the designer the load stops here and nothing below runs.
+        If Me.DesignMode Then
             Exit Sub
         End If
 
@@ -92,7 +92,7 @@ Partial Public Class frmStaffEdit_API
 
         ' The accruals tab is removed whenever it is present, so the form always starts without
         ' it.
-        If TabPagesContain(DirectCast(GetMainTabControl(Me), TabControl).TabPages, GetAccrualsTab(Me)) Then
+        If frmNewLookStaffEdit_API.TabPagesContain(DirectCast(GetMainTabControl(Me), TabControl).TabPages, GetAccrualsTab(Me)) Then
             DirectCast(GetTabPages(GetMainTabControl(Me)), TabControl.TabPageCollection).Remove(DirectCast(GetAccrualsTab(Me), TabPage))
         End If
 
@@ -105,7 +105,7 @@ Partial Public Class frmStaffEdit_API
             SetControlVisible(GetParallelPayrollCodeBox(Me), False)
         End If
 
-        oPayrollFormat = DirectCast(OpenPayrollFormat(Me, _comodFiles.GarviDex.PayrollFormat), PayrollExporter.IAppInfo)
+        oPayrollFormat = DirectCast(PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.PayrollFormat), PayrollExporter.IAppInfo)
         ' With no payroll format opened, the refresh button is always hidden.
         If oPayrollFormat IsNot Nothing Then
             sButtonTitle = ""
@@ -117,7 +117,7 @@ Partial Public Class frmStaffEdit_API
         End If
 
         If _comodFiles.GarviDex.RunningParallelPayrolls Then
-            oParallelPayrollFormat = DirectCast(OpenPayrollFormat(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
+            oParallelPayrollFormat = DirectCast(PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
             If oParallelPayrollFormat Is Nothing Then
                 btnDBParallelRefresh.Visible = False
             Else
@@ -144,7 +144,7 @@ Partial Public Class frmStaffEdit_API
                 DirectCast(GetUsrColumns(GetRatesGrid(Me)), uctGrid.columnAddInfo).Add(110, CStr(ResolveControlIndex(136974)), uctGrid.enumType.TEXT, False, Nothing, Nothing)
             Case Else
                 If oPayrollFormat IsNot Nothing Then
-                    SetButtonText(GetHideOnTimesheetCheck(Me), ConcatStrings(ResolveControlIndex(419960), GetAppTitle(oPayrollFormat)))
+                    SetButtonText(GetHideOnTimesheetCheck(Me), ConcatStrings(ResolveControlIndex(419960), PayrollExporter.GetAppTitle(oPayrollFormat)))
                     bShowPayCol = False
                     bFreeTextPayCol = False
                     ' bShowPayCol and bFreeTextPayCol are reset before the call and filled in by
@@ -182,7 +182,7 @@ Partial Public Class frmStaffEdit_API
                 Case modEnums.enmPayrollFormat.ATTACHE, modEnums.enmPayrollFormat.ATTACHE_BI
                     DirectCast(GetUsrColumns(grdRates), uctGrid.columnAddInfo).Add(110, StringResources2.StringTable.GetMessageText(136974), uctGrid.enumType.TEXT, False, Nothing, Nothing)
                 Case Else
-                    oParallelDB = DirectCast(OpenPayrollFormat(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
+                    oParallelDB = DirectCast(PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
                     If oParallelDB Is Nothing Then
                         DirectCast(GetUsrColumns(GetRatesGrid(Me)), uctGrid.columnAddInfo).Add(110, "", uctGrid.enumType.TEXT, False, Nothing, Nothing)
                         SetColumnInfoVisible(GetUsrColumn(grdRates, 3), False)
@@ -224,7 +224,7 @@ Partial Public Class frmStaffEdit_API
         btnRemoveQualification.Visible = Not _comodFiles.GarviDex.CentralisedPayrollBureau OrElse (_comodFiles.GarviDex.ThisLocationIsPayrollBureau AndAlso mPayDetails.QualsControlledByCentral) OrElse (_comodFiles.GarviDex.CentralisedPayrollBureau AndAlso Not mPayDetails.QualsControlledByCentral)
         DirectCast(GetQualificationsGrid(Me), Control).Enabled = Not _comodFiles.GarviDex.CentralisedPayrollBureau OrElse (_comodFiles.GarviDex.ThisLocationIsPayrollBureau AndAlso mPayDetails.QualsControlledByCentral) OrElse (_comodFiles.GarviDex.CentralisedPayrollBureau AndAlso Not mPayDetails.QualsControlledByCentral)
 
-        ResizeGridColumn(GetRatesGrid(Me), 110, 0)
+        DirectCast(GetRatesGrid(Me), uctGrid).ResizeColumn(110, 0)
         DirectCast(GetRatesGrid(Me), uctGrid).ResizeColumn(60, 1)
 
         ' When accruals can be shown, the pay level controls and the rates grid are hidden.
@@ -282,7 +282,7 @@ Partial Public Class frmStaffEdit_API
                 DirectCast(GetCboStore(Me), uctSortedCombo).Add(oSite.FullSiteName, oSite.FullSiteName, New SiteDetail(oSite.SiteName, oSite.SeparatePayrollForMainSite), True)
                 oSite = Nothing
             Next
-            RefreshAndSortCombo(GetCboStore(Me))
+            DirectCast(GetCboStore(Me), uctSortedCombo).RefreshAndSort()
 
             If mbForEdit Then
                 ' The first entry of mOrig.Sites is the main store and is matched on SiteName. An
@@ -291,7 +291,7 @@ Partial Public Class frmStaffEdit_API
                     DirectCast(GetCboStore(Me), uctSortedCombo).SelectFirstItem(False)
                 Else
                     For iMainSite = 0 To _comodFiles.GarviDex.Sites.Count - 1
-                        If ConditionalObjectsEqual(_comodFiles.GarviDex.Sites(iMainSite).SiteName, GetUniqueListItem(mOrig.Sites, 0), False) Then
+                        If Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(_comodFiles.GarviDex.Sites(iMainSite).SiteName, mOrig.Sites(0), False) Then
                             Try
                                 SetSortedComboText(GetCboStore(Me), _comodFiles.GarviDex.Sites(iMainSite).FullSiteName)
                             Catch ex As Exception
@@ -316,7 +316,7 @@ Partial Public Class frmStaffEdit_API
                                 sSeparateSite = _comodFiles.GarviDex.Sites(iSiteIndex).SeparatePayrollForMainSite
                                 If Not mOrig.Sites.Contains(sSeparateSite) Then
                                     For iItem = 0 To DirectCast(GetListViewItems(GetOtherStoresListView(Me)), ListView.ListViewItemCollection).Count - 1
-                                        If ConditionalObjectsEqual(DirectCast(GetListViewItems(GetOtherStoresListView(Me)), ListView.ListViewItemCollection)(iItem).Tag, sSeparateSite, False) Then
+                                        If Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(DirectCast(GetListViewItems(GetOtherStoresListView(Me)), ListView.ListViewItemCollection)(iItem).Tag, sSeparateSite, False) Then
                                             SetListViewItemChecked(DirectCast(GetListViewItems(GetOtherStoresListView(Me)), ListView.ListViewItemCollection)(iItem), True)
                                             Exit For
                                         End If
@@ -412,7 +412,7 @@ Partial Public Class frmStaffEdit_API
 
             ' If the default department cannot be selected, the first entry is used.
             Try
-                SetComboText(GetDepartmentCombo(Me), GetStaffDefaultDepartment(mOrig, msSiteName, _comodFiles.GarviDex))
+                SetComboText(GetDepartmentCombo(Me), StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(mOrig, msSiteName, _comodFiles.GarviDex))
             Catch ex As Exception
                 SetComboSelectedIndex(GetDepartmentCombo(Me), 0)
             End Try
@@ -509,7 +509,7 @@ Partial Public Class frmStaffEdit_API
                 ElseIf mOrig.Gender = CStr(ResolveControlIndex(32774)) Then
                     sGender = CStr(ResolveControlIndex(275606))
                 End If
-                DirectCast(GetCmbGender(Me), ComboBox).Text = CStr(If(CompareStrings(ToUpperString(mOrig.Gender), ResolveControlIndex(420098), False) = 0, ResolveControlIndex(321170), sGender))
+                DirectCast(GetCmbGender(Me), ComboBox).Text = CStr(If(CompareStrings(UCase(mOrig.Gender), ResolveControlIndex(420098), False) = 0, ResolveControlIndex(321170), sGender))
             Catch ex As Exception
             End Try
 
@@ -618,13 +618,13 @@ Partial Public Class frmStaffEdit_API
                 mOrig.StartDate.Value = RosterRules2.StaffRosterHelpers.GetStartDate(mOrig.Code)
             End If
 
-            SiteStaffLink = DirectCast(ComputeStringResult(modSession.Username, GetStaffListItemCode(mOrig)), cls_v2_SiteStaffLink)
+            SiteStaffLink = DirectCast(Global.Support.LateBinding.VbInteropHelpers.FetchStaffLink(modSession.Username, GetStaffListItemCode(mOrig)), cls_v2_SiteStaffLink)
 
             ' There are two mobile clocking modes. The newer app is used when the staff code ends
             ' with the marker text or the site-staff link says so, and the portal site is enabled.
             ' Otherwise the older username and password fields are filled.
             If RosterRules2.StaffRosterHelpers.AllowsMobileClock(CStr(GetStaffListItemCode(mOrig))) Then
-                If (CStr(ConvertStringHelper(GetStaffListItemCode(mOrig))).EndsWith(CStr(ResolveControlIndex(420228))) OrElse ConditionalObjectsEqual(GetMobileClockinWithApp(SiteStaffLink), ResolveControlIndex(12138), False)) AndAlso CompareStrings(modSportal.SportalSiteRec.SiteEnabled, StringResources2.StringTable.GetMessageText(12138), False) = 0 Then
+                If (CStr(CStr(GetStaffListItemCode(mOrig))).EndsWith(CStr(ResolveControlIndex(420228))) OrElse Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(GetMobileClockinWithApp(SiteStaffLink), ResolveControlIndex(12138), False)) AndAlso CompareStrings(modSportal.SportalSiteRec.SiteEnabled, StringResources2.StringTable.GetMessageText(12138), False) = 0 Then
                     chkNewMobileApp(False) = mOrig.AllowMobileClock
                     ' Mobile clocking defaults to on only for new staff; an edit keeps the stored
                     ' setting.
@@ -641,7 +641,7 @@ Partial Public Class frmStaffEdit_API
                     If Not RosterRules2.StaffRosterHelpers.GetMobileClockPassword(CStr(GetStaffListItemCode(mOrig))).EndsWith(StringResources2.StringTable.GetMessageText(420228)) Then
                         SetTextBoxText(GetMobileClientBox(Me), ResolveControlIndex(420246))
                         SetTextBoxText(GetMobileUsernameBox(Me), GetTextBoxText(GetTxtEmail(Me)))
-                        SetTextBoxText(GetMobilePasswordBox(Me), ConcatStrings(NewGuidValue().ToString(), ResolveControlIndex(420228)))
+                        SetTextBoxText(GetMobilePasswordBox(Me), ConcatStrings(Guid.NewGuid().ToString(), ResolveControlIndex(420228)))
                     End If
                 Else
                     DirectCast(GetChkMobile(Me), uctGroupCheck)(False) = mOrig.AllowMobileClock
@@ -649,7 +649,7 @@ Partial Public Class frmStaffEdit_API
                     SetTextBoxText(txtMobileUsername, mOrig.MobileClockUsername)
                     ' When the staff code carries the marker suffix, it is stripped before the
                     ' password is shown.
-                    If StringEndsWith(ConvertStringHelper(GetStaffListItemCode(mOrig)), StringResources2.StringTable.GetMessageText(420228)) Then
+                    If StringEndsWith(CStr(GetStaffListItemCode(mOrig)), StringResources2.StringTable.GetMessageText(420228)) Then
                         DirectCast(GetMobilePasswordBox(Me), TextBox).Text = CStr(StringReplace(mOrig.MobileClockPassword, ResolveControlIndex(420228), ""))
                     Else
                         DirectCast(GetMobilePasswordBox(Me), TextBox).Text = mOrig.MobileClockPassword
@@ -670,7 +670,7 @@ Partial Public Class frmStaffEdit_API
                 If mStandardShifts Is Nothing OrElse mStandardShifts.Count = 0 Then
                     SetDateTimePickerValue(GetStartTemplateFromPicker(Me), GetCurrentDateTime().Date)
                 Else
-                    DirectCast(GetStartTemplateFromPicker(Me), DateTimePicker).Value = ParseDateHelper(msSiteName, GetStaffListItemCode(mOrig)).Date
+                    DirectCast(GetStartTemplateFromPicker(Me), DateTimePicker).Value = RosterRules2.StaffRosterHelpers.GetShiftTemplateStartDate(msSiteName, CStr(GetStaffListItemCode(mOrig))).Date
                 End If
             Catch ex As Exception
                 SetDateTimePickerValue(GetStartTemplateFromPicker(Me), GetCurrentDateTime().Date)
@@ -840,13 +840,13 @@ Partial Public Class frmStaffEdit_API
 
         ' Accrual editing depends on the pay group in effect now. Outside a centralised payroll,
         ' with accruals in use, nothing in this block changes.
-        If GroupUsesAccruals(_comodFiles.Groups.GetPayGroupAt(GetCurrentDateTime())) Then
+        If _comodFiles.Groups.GetPayGroupAt(GetCurrentDateTime()).UsesAccruals() Then
             If _comodFiles.GarviDex.CentralisedPayrollBureau Then
                 If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                     ' AndAlso keeps SyncSites from running, and the selected key from being read,
                     ' when the store combo's value is -1.
                     If DirectCast(GetCboStore(Me), uctSortedCombo)(False) <> -1 AndAlso SiteSync.SyncHelpers.SyncSites(Me, CStr(GetMainSiteName(DirectCast(DirectCast(GetCboStore(Me), uctSortedCombo).SelectedKey, SiteDetail))), False) Then
-                        InvokeDisableAccrualEditing(Me)
+                        DisableAccrualEditing()
                     End If
                     If Not mPayDetails.QualsControlledByCentral Then
                         RemoveTabPage(GetTabPages(GetMainTabControl(Me)), GetTabQualifications(Me))
@@ -869,17 +869,17 @@ Partial Public Class frmStaffEdit_API
                         End If
                         ' Payroll staff whose first site differs from modSession.Username lose the
                         ' double-click and adjust actions.
-                        If mOrig.Sites.Count > 0 AndAlso Not mbIsNonPayroll AndAlso CompareObjectsNotEqual(GetUniqueListItem(mOrig.Sites, 0), modSession.Username, False) Then
+                        If mOrig.Sites.Count > 0 AndAlso Not mbIsNonPayroll AndAlso Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectNotEqual(mOrig.Sites(0), modSession.Username, False) Then
                             RemoveDoubleClickHandler(GetAccrualsListView(Me), New EventHandler(AddressOf OnAccrualDoubleClick))
                             SetControlEnabled(GetAdjustButton(Me), False)
                         End If
                     Else
-                        InvokeDisableAccrualEditing(Me)
+                        DisableAccrualEditing()
                     End If
                 End If
             End If
         Else
-            InvokeDisableAccrualEditing(Me)
+            DisableAccrualEditing()
         End If
 
         If mbCanEditStaffExt Then
@@ -923,7 +923,7 @@ Partial Public Class frmStaffEdit_API
         End If
 
         If mbCanEditStaffExt Then
-            If GetHelperFlag() Then
+            If RosterRules2.StaffRosterHelpers.UsesLocations() Then
                 lstLocations = Nothing
                 ' If the location list cannot be read, the list view is left untouched.
                 If modAPILocationOptionsv2_0.List(Me, msSiteName, New List(Of String)(), lstLocations, False, False) Then
@@ -941,14 +941,14 @@ Partial Public Class frmStaffEdit_API
                         End If
                     Next
                 End If
-            ElseIf TabPagesContain(GetTabPages(tbcMain), GetTabLocations(Me)) Then
+            ElseIf frmNewLookStaffEdit_API.TabPagesContain(GetTabPages(tbcMain), GetTabLocations(Me)) Then
                 ' Without the helper flag the locations tab is removed.
                 DirectCast(GetMainTabControl(Me), TabControl).TabPages.Remove(tabLocations)
             End If
         End If
 
         dtQualifications = New DataTable()
-        If TabPagesContain(GetTabPages(tbcMain), GetTabQualifications(Me)) Then
+        If frmNewLookStaffEdit_API.TabPagesContain(GetTabPages(tbcMain), GetTabQualifications(Me)) Then
             With dtQualifications
                 DirectCast(.Columns, DataColumnCollection).Add(CStr(ResolveControlIndex(245602)), ResolveTypeFromHandle(GetTypeHandleFromToken(16777226)))
                 .Columns.Add(StringResources2.StringTable.GetMessageText(303272), ResolveTypeFromHandle(GetTypeHandleFromToken(16777226)))
@@ -969,7 +969,7 @@ Partial Public Class frmStaffEdit_API
                 If dictQuals IsNot Nothing Then
                     For iKey = 0 To dictQuals.Count - 1
                         sKey = dictQuals.Keys(iKey)
-                        iQual = FindQualificationIndex2(_comodFiles.Qualification, sKey)
+                        iQual = _comodFiles.Qualification.IndexOf(sKey)
                         If iQual <> -1 Then
                             oAttained = DBNull.Value
                             oExpiry = DBNull.Value
@@ -992,7 +992,7 @@ Partial Public Class frmStaffEdit_API
                 If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                     For iSiteQual = 0 To GetUniqueListCount(mOrig.Sites) - 1
                         dictSiteQuals = New APIDictionaryList(Of String, Qualification)()
-                        If mOrig.SiteInfo.ContainsKey(CStr(ToStringValue(GetUniqueListItem(mOrig.Sites, iSiteQual)))) Then
+                        If mOrig.SiteInfo.ContainsKey(CStr(ToStringValue(mOrig.Sites(iSiteQual)))) Then
                             dictSiteQuals = mOrig.SiteInfo(CStr(ToStringValue(mOrig.Sites(iSiteQual)))).Qualifications
                             For iSiteKey = 0 To GetQualificationCount2(dictSiteQuals) - 1
                                 sSiteQualKey = dictSiteQuals.Keys(iSiteKey)
@@ -1028,7 +1028,7 @@ Partial Public Class frmStaffEdit_API
             SetGridSelectionMode(grdQualifications, SelectionModeEnum.Row)
 
             oFocusStyle = GetCellStyleFocus(DirectCast(grdQualifications, C1FlexGridBase).Styles)
-            SetCellBackColor(oFocusStyle, GetSelectionHighlightColor())
+            SetCellBackColor(oFocusStyle, SystemColors.Highlight)
             SetCellForeColor(oFocusStyle, Color.White)
 
             ' Row 0 is the header, so colouring starts at row 1 and uses each row's qualification
@@ -1053,7 +1053,7 @@ Partial Public Class frmStaffEdit_API
         LoadAccruals(False)
         _comodLockForm.ForceReEnableControls(Me)
         Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
-        CenterFormToParent(Me)
+        Me.CenterToParent()
     End Sub
 
 End Class

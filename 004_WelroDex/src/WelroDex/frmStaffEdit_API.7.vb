@@ -50,7 +50,7 @@ Partial Public Class frmStaffEdit_API
                 CType(GetHideOnTimesheetCheck(Me), Control).Enabled = True
             End If
 
-            If GroupUsesFixedHours(mpayUse.Groups(i)) Then
+            If mpayUse.Groups(i).UsesFixedHours() Then
                 pnlHrsPer.Visible = True
                 chkManualHours.Visible = True
                 lblHours.Visible = True
@@ -60,7 +60,7 @@ Partial Public Class frmStaffEdit_API
                 ' btnManualHours.Tag and cannot be typed.
                 If chkManualHours(False) Then
                     updHours.Enabled = False
-                    updHours.Value = CDec(GetTotalHours(CType(btnManualHours.Tag, HoursTotal)))
+                    updHours.Value = CDec(CType(btnManualHours.Tag, HoursTotal).TotalHours())
                 Else
                     updHours.Enabled = Not _comodFiles.GarviDex.CentralisedPayrollBureau OrElse _comodFiles.GarviDex.ThisLocationIsPayrollBureau OrElse Not _comodFiles.GarviDex.Custom.SiteUnderCentralCanCreateStaff
                     If mpayUse.Groups(i).UsesWeeklySalary() Then
@@ -108,8 +108,8 @@ Partial Public Class frmStaffEdit_API
                         If Not lGroupNames.Contains(s) Then
                             PopulateRateGrid(mpayUse.GroupUsesColumn(mpayUse.Groups(i).Name, s, True), s, sAltName,
                                 StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetAltHourlyRate(mOrig, s, GetCurrentDateTime(), _comodFiles.PayLevels, _comodFiles.GarviDex, _comodFiles.PayLevelAutoAdjust, True, ""),
-                                CStr(GetPayrollRateCode(mOrig, s, False)),
-                                CStr(If(_comodFiles.GarviDex.RunningParallelPayrolls, GetPayrollRateCode(mOrig, s, True), "")),
+                                CStr(StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetPayrollCodeForAltHourlyRate(mOrig, s, False)),
+                                CStr(If(_comodFiles.GarviDex.RunningParallelPayrolls, StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetPayrollCodeForAltHourlyRate(mOrig, s, True), "")),
                                 pCol.MapToMYOB)
                             lGroupNames.Add(s)
                             ' An optional rate's row, which is the last row just added, is hidden
@@ -136,7 +136,7 @@ Partial Public Class frmStaffEdit_API
                 mbEntReq = True
                 CType(GetEntitlementsListView(Me), ListView).Items.Clear()
                 For iGroup = 0 To glEntitlements.Count - 1
-                    lvi = CType(GetEntitlementsListView(Me), ListView).Items.Add(CStr(GetEntitleDisplayName(glEntitlements(iGroup))))
+                    lvi = CType(GetEntitlementsListView(Me), ListView).Items.Add(glEntitlements(iGroup).ToString())
                     lvi.Tag = glEntitlements(iGroup).Name
                     If mbForEdit Then
                         ' When editing, every entitlement is ticked unless the staff member's
@@ -152,16 +152,16 @@ Partial Public Class frmStaffEdit_API
                         End If
                     Next
                 Next
-                InvokeSetEntitlementVisibility(Me, True)
+                SetEntitlementVisibility(True)
             Else
-                InvokeSetEntitlementVisibility(Me, False)
+                SetEntitlementVisibility(False)
                 mbEntReq = False
             End If
 
             LoadAccruals(True)
             CType(GetPnlAvgWeeklyHrs(Me), Control).Visible = mpayUse.Groups(i).AccrualsUseAvgWeeklyHrs()
         Else
-            InvokeSetEntitlementVisibility(Me, False)
+            SetEntitlementVisibility(False)
             lblCasLoaded.Visible = False
             pnlHrsPer.Visible = False
             chkManualHours.Visible = False
@@ -206,7 +206,7 @@ Partial Public Class frmStaffEdit_API
                 mbOverrideReq = True
                 ' Fixed-hours groups pre-fill from the stored override hours, and other groups
                 ' from FixedHours. The box is ticked only when that value is above zero.
-                If GroupUsesFixedHours(mpayUse.Groups(c)) Then
+                If mpayUse.Groups(c).UsesFixedHours() Then
                     CType(GetUpdHrsBefOT(Me), NumericUpDown).Value = CDec(mOrig.OverrideOvertimeHours)
                     If mOrig.OverrideOvertimeHours > 0.0F Then
                         chkOverride(False) = True

@@ -202,7 +202,7 @@ Partial Public Class frmStaffEdit_API
         Dim bHasParallelColumn As Boolean
         Dim dbParallel As PayrollExporter.IAppInfo
 
-        dbMain = OpenPayrollFormat(_comodFiles.GarviDex.PayrollFormat)
+        dbMain = PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.PayrollFormat)
         ' The code list is skipped unless a payroll format opens and reports a timesheet column.
         bSkipList = True
 
@@ -223,7 +223,7 @@ Partial Public Class frmStaffEdit_API
         End If
 
         If _comodFiles.GarviDex.RunningParallelPayrolls Then
-            dbParallel = OpenPayrollFormat(_comodFiles.GarviDex.ParallelPayrollFormat)
+            dbParallel = PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.ParallelPayrollFormat)
             bSkipParallelList = True
 
             If dbParallel IsNot Nothing Then

@@ -8,7 +8,7 @@ Partial Public Class frmStaffEdit_API
         Dim clTempcbsSettings As clGlobalSettings
 
         clTempcbsSettings = Clone(Of clGlobalSettings)(GlobalSettings)
-        clTempcbsSettings = CType(ToParallelSettings(clTempcbsSettings), clGlobalSettings)
+        clTempcbsSettings = CType(frmNewLookMain.ToParallelSettings(clTempcbsSettings), clGlobalSettings)
 
         PromptCredentialsAndRefreshColumns(True, GarviDex.ParallelPayrollFormat, clTempcbsSettings.MYOB)
     End Sub
@@ -21,7 +21,7 @@ Partial Public Class frmStaffEdit_API
         ' The loop body runs at most once. A successful refresh ends with Exit Do, and a cancelled
         ' prompt returns through failpoint.
         Do
-            clBD = CType(OpenPayrollFormat(Me, enmPayrollFormat), PayrollExporter.IAppInfo)
+            clBD = CType(PayrollExporter.CreateDB(Me, enmPayrollFormat), PayrollExporter.IAppInfo)
             ' Without an exporter, nothing is refreshed and no combo list is touched.
             If clBD Is Nothing Then Exit Sub
 

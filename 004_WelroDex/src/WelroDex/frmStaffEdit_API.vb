@@ -1151,5 +1151,105 @@ Partial Public Class frmStaffEdit_API
     Friend Shared Function GetCellValue(ByVal target As Object) As Object
         Return Global.WelroDex.frmImportStaff_API.GetCellValue(target)
     End Function
+
+    Friend Shared Function GetParallelRefreshButton(ByVal target As Object) As Button
+        Return DirectCast(target, frmStaffEdit_API).btnDBParallelRefresh
+    End Function
+
+    Friend Shared Function GetRefreshButton(ByVal target As Object) As Button
+        Return DirectCast(target, frmStaffEdit_API).btnDBRefresh
+    End Function
+
+    Friend Shared Function GetMinRosteredHoursCheck(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmStaffEdit_API).chkMinRosteredHrs
+    End Function
+
+    Friend Shared Function GetMinRosteredHoursLabel(ByVal target As Object) As Label
+        Return DirectCast(target, frmStaffEdit_API).lblMinRosteredHrs
+    End Function
+
+    Friend Shared Function GetOverrideLimitHoursCheckBox(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideLimitHoursValue
+    End Function
+
+    Friend Shared Function GetOverrideMinHoursCheckBox(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmStaffEdit_API).chkOverrideMinHoursValue
+    End Function
+
+    Friend Shared Function GetOverrideMobileTextBox(ByVal target As Object) As TextBox
+        Return DirectCast(target, frmStaffEdit_API).txtOverrideMobileValue
+    End Function
+
+    Friend Shared Function GetPanelThree(ByVal target As Object) As Panel
+        Return DirectCast(target, frmStaffEdit_API).Panel3
+    End Function
+
+    Friend Shared Function GetDobPicker(ByVal target As Object) As uctDate
+        Return DirectCast(target, frmStaffEdit_API).dteDOB
+    End Function
+
+    Friend Shared Function GetAccrueAsAtPicker(ByVal target As Object) As uctDate
+        Return DirectCast(target, frmStaffEdit_API).dteAccrueAsAt
+    End Function
+
+    Friend Shared Function GetAvgWeeklyHoursBox(ByVal target As Object) As NumericUpDown
+        Return DirectCast(target, frmStaffEdit_API).updAvgWeeklyHrs
+    End Function
+
+    Friend Shared Function GetContactAddressTextBox(ByVal target As Object) As TextBox
+        Return DirectCast(target, frmStaffEdit_API).txtEmpContactAddress
+    End Function
+
+    Friend Shared Function GetContactMobileTextBox(ByVal target As Object) As TextBox
+        Return DirectCast(target, frmStaffEdit_API).txtEmpContactMobile
+    End Function
+
+    Friend Shared Function CanRefreshTimesheetColumnCodes(ByVal payrollApp As Object) As Boolean
+        Return DirectCast(payrollApp, PayrollExporter.IAppInfo).AllowRefreshTimesheetColumnCodeList()
+    End Function
+
+    Friend Shared Function DateToString(ByVal value As Date) As String
+        Return value.ToShortDateString()
+    End Function
+
+    Friend Shared Function GetGridCell(ByVal cells As Object, ByVal index As Integer) As Object
+        Return DirectCast(cells, DataGridViewCellCollection)(index)
+    End Function
+
+    Friend Shared Function GetGridRowAt(ByVal rows As Object, ByVal index As Integer) As Object
+        Return DirectCast(rows, C1.Win.C1FlexGrid.RowCollection)(index)
+    End Function
+
+    Friend Shared Function GetRowColStyleNew(ByVal rowCol As Object) As Object
+        Return DirectCast(rowCol, C1.Win.C1FlexGrid.RowCol).StyleNew
+    End Function
+
+    Friend Shared Function StringEndsWith(ByVal text As Object, ByVal suffix As Object) As Boolean
+        Return CStr(text).EndsWith(CStr(suffix))
+    End Function
+
+    Friend Shared Function StringReplace(ByVal text As Object, ByVal find As Object, ByVal replacement As Object) As Object
+        Return CStr(text).Replace(CStr(find), CStr(replacement))
+    End Function
+
+    Friend Shared Sub AddTabPage(ByVal pages As Object, ByVal page As Object)
+        DirectCast(pages, TabControl.TabPageCollection).Add(DirectCast(page, TabPage))
+    End Sub
+
+    Friend Shared Sub RemoveTabPage(ByVal pages As Object, ByVal page As Object)
+        DirectCast(pages, TabControl.TabPageCollection).Remove(DirectCast(page, TabPage))
+    End Sub
+
+    Friend Shared Sub RemoveControl(ByVal controls As Object, ByVal control As Object)
+        DirectCast(controls, Control.ControlCollection).Remove(DirectCast(control, Control))
+    End Sub
+
+    Friend Shared Sub RemoveDoubleClickHandler(ByVal target As Object, ByVal handler As EventHandler)
+        RemoveHandler DirectCast(target, Control).DoubleClick, handler
+    End Sub
+
+    Friend Shared Sub SetOwnerEX(ByVal form As Object, ByVal owner As Object)
+        DirectCast(form, Form).Owner = DirectCast(owner, Form)
+    End Sub
 End Class
 End Namespace

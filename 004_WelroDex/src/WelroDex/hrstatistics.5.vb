@@ -22,7 +22,7 @@ Partial Public Class hrstatistics
         datalist = New SortedList(Of String, SortedList)
         value = StringResources2.StringTable.GetMessageText(518570)
         'Load all Location names into the DataList
-        With lstStaffs
+        With grdsites
             x1list = New SortedList
             rowCountLessOne = .Rows.Count - 1
             ' Row 0 is skipped because it is the grid's header row. Column 0 holds the selection
@@ -53,11 +53,11 @@ Partial Public Class hrstatistics
         frmgraph = New frmgraph
         frmgraph.Name = StringResources2.StringTable.GetMessageText(518394)
         frmgraph.Footertext = "Ethnic Report of Employees Rostered between " & FromToDatesstr()
-        frmgraph.Text = StringResources2.StringTable.GetMessageText(518592) & dtpTo.Value.ToString(StringResources2.StringTable.GetMessageText(67538))
+        frmgraph.Text = StringResources2.StringTable.GetMessageText(518592) & dtpEndDate.Value.ToString(StringResources2.StringTable.GetMessageText(67538))
         ' Location report showing number of employees in each location.
         frmgraph.WhichReport = frmgraph.eReportList.LocationReport
         frmgraph.DataList = datalist
-        _utils.AddFormToTab(tabstatistics, frmgraph, True, False, StringResources2.StringTable.GetMessageText(518644))
+        _utils.AddFormToTab(tcReports, frmgraph, True, False, StringResources2.StringTable.GetMessageText(518644))
     End Sub
 
     Public Sub ShowEmploymentBasis()
@@ -97,7 +97,7 @@ Partial Public Class hrstatistics
         Next
         datalist.Add(value, totalsList)
 
-        With lstStaffs
+        With grdsites
             rowCountLessOne = .Rows.Count - 1
             For row = 1 To rowCountLessOne
                 If CBool(.Item(row, 0)) Then
@@ -134,10 +134,10 @@ Partial Public Class hrstatistics
         frmgraph = New frmgraph
         frmgraph.Name = StringResources2.StringTable.GetMessageText(518394)
         frmgraph.Footertext = "Ethnic Report of Employees Rostered between " & FromToDatesstr()
-        frmgraph.Text = StringResources2.StringTable.GetMessageText(518684) & dtpTo.Value.ToString(StringResources2.StringTable.GetMessageText(67538))
+        frmgraph.Text = StringResources2.StringTable.GetMessageText(518684) & dtpEndDate.Value.ToString(StringResources2.StringTable.GetMessageText(67538))
         frmgraph.WhichReport = frmgraph.eReportList.EmploymentBasisReport
         frmgraph.DataList = datalist
-        _utils.AddFormToTab(tabstatistics, frmgraph, True, False, StringResources2.StringTable.GetMessageText(518748))
+        _utils.AddFormToTab(tcReports, frmgraph, True, False, StringResources2.StringTable.GetMessageText(518748))
     End Sub
 
     Public Sub ShowAges()
@@ -177,7 +177,7 @@ Partial Public Class hrstatistics
         'If no data then return
         If totalsdt Is Nothing Then Exit Sub
         ' Ages are measured at the end of the reporting period, not at today's date.
-        toDate = dtpTo.Value
+        toDate = dtpEndDate.Value
         With totalsdt
             For row = 0 To .Rows.Count - 1
                 value = CStr(.Rows(row)(StringResources2.StringTable.GetMessageText(518814)))
@@ -215,10 +215,10 @@ Partial Public Class hrstatistics
         AgesChart.DataList = datalist
         AgesChart.Footertext = StringResources2.StringTable.GetMessageText(518834) & FromToDatesstr()
         AgesChart.Name = StringResources2.StringTable.GetMessageText(518902)
-        AgesChart.Text = StringResources2.StringTable.GetMessageText(518930) & dtpTo.Value.ToString(StringResources2.StringTable.GetMessageText(67538))
+        AgesChart.Text = StringResources2.StringTable.GetMessageText(518930) & dtpEndDate.Value.ToString(StringResources2.StringTable.GetMessageText(67538))
         AgesChart.WhichReport = frmgraph.eReportList.AgeBands
         AgesChart.ChartStyle = Chart2DTypeEnum.Bar
-        _utils.AddFormToTab(tabstatistics, AgesChart, True, False, StringResources2.StringTable.GetMessageText(519030))
+        _utils.AddFormToTab(tcReports, AgesChart, True, False, StringResources2.StringTable.GetMessageText(519030))
 
     End Sub
 

@@ -51,5 +51,27 @@ Partial Public Class hrstatistics
         End Try
     End Sub
 
+    ' Texts the statistics form uses; the prompt and date format are the ones its sibling
+    ' reports use for the same purpose.
+    Private Const cEXCEL As String = "Excel"
+    ' The query grid's tab (see LoadStaffList), the one tab that holds no chart.
+    Private Const WorkHourGraphCaption As String = "Roster"
+
+    ''' <summary>Asks whether to open the workbook just saved.</summary>
+    Private Shared ReadOnly Property mess186 As String
+        Get
+            Return StringTable.StringTable.GetMessageText(497204)
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property cnShortDateFormat As String
+        Get
+            Return StringResources2.StringTable.GetMessageText(67538)
+        End Get
+    End Property
+
+    Friend Shared Function GetGraphPanel(ByVal graph As frmgraph) As Object
+        Return graph.Panel1
+    End Function
 End Class
 End Namespace

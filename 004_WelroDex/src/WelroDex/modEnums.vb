@@ -225,6 +225,8 @@ Public Module modEnums
         FIRST_PATIENT
         FIRST_PATIENT_UNTIL_CLOSE
         FIRST_PATIENT_UNTIL_REQUIRED
+        ' Each piece keeps its own end type rather than one for the whole shift.
+        USE_GLOBAL
     End Enum
 
     <Serializable()> _

@@ -108,7 +108,7 @@ Partial Public Class uctBudget
     Public Sub DisableFinancials()
         ' Timesheet is checked before both options are hidden, so a user without SEE_FINANCIALS
         ' cannot return to the dollar view.
-        If Access <> enumUserPerm.SEE_FINANCIALS Then
+        If Not Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
             With radTimesheet
                 .Checked = True
                 .Visible = False

@@ -164,7 +164,7 @@ Partial Public Class uctBudget
 
     Public Sub LoadData()
 
-        If rdoDollars.Checked Then
+        If radDollars.Checked Then
             FillWages()
             SetGridStyle()
 

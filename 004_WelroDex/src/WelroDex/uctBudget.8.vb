@@ -75,7 +75,7 @@ Partial Public Class uctBudget
                 DayColumn.DataType = ColType
                 ' Caption shows the weekday name over the date, for example "Mon" then "3/6",
                 ' counted from the timesheet start date.
-                DayColumn.Caption = DayFromIndex(c, _comodFiles.GarviDex.StartingWeekDayIndex, True).ToString & Environment.NewLine & Timesheet.TimeSheetStartDate.AddDays(c).ToString("d/M")
+                DayColumn.Caption = _comodMain.GetWeekdayNameFromIndex(c, _comodFiles.GarviDex.StartingWeekDayIndex, True).ToString & Environment.NewLine & Timesheet.TimeSheetStartDate.AddDays(c).ToString("d/M")
                 dt.Columns.Add(DayColumn)
 
                 If c = 13 Then
@@ -234,9 +234,8 @@ Partial Public Class uctBudget
             ' add amount specified to be spread over budget dept
             drCurrent = dtWageTotals.NewRow()
 
-            ' This is the per-day share of the spread amount across 7 or 14 days, passed through
-            ' ApplyLoading with 2 as its second argument.
-            Dim weekTotal As Single = CSng(clBroadcast.clPayPeriod.AwardInfo.ApplyLoading(_comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets / IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7), 2))
+            ' This is the per-day share of the spread amount across 7 or 14 days, rounded to cents.
+            Dim weekTotal As Single = CSng(Math.Round(_comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets / IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7), 2))
             ' The last day takes whatever remains after the other days, so the row always sums
             ' back to SpreadAmountAcrossBudgets. For example, with 100 weekly and a per-day value
             ' of 14.29, the last day gets 100 - 14.29*6 = 14.26.

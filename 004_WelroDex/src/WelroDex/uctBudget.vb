@@ -118,5 +118,59 @@ Partial Public Class uctBudget
     Friend Shared Function IsRebrandDarkModeEnabled() As Boolean
         Return Global.WelroDex._comodMain.UseRebrandDarkMode()
     End Function
+
+    ''' <summary>Styles the costing grid again after it is resized (new look).</summary>
+    Private Sub NewLookAdjustGridSize(ByVal sender As Object, ByVal e As EventArgs)
+        RemoveHandler CType(grdCosting, C1.Win.C1FlexGrid.C1FlexGrid).SizeChanged, AddressOf NewLookAdjustGridSize
+        NewLookSetGridStyle()
+        AddHandler CType(grdCosting, C1.Win.C1FlexGrid.C1FlexGrid).SizeChanged, AddressOf NewLookAdjustGridSize
+    End Sub
+
+    ' Helpers for the budget view's own code.
+
+    Private Shared Function BuildPrintableRoster(ByVal rosterDate As Date, ByVal roster As ObsaTo.Core.Roster) As Object
+        Return RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(rosterDate, roster)
+    End Function
+
+    ''' <summary>The roster day for the date (the day list is keyed by date).</summary>
+    Private Shared Function GetDayEntry(ByVal days As Object, ByVal dayDate As Date) As Object
+        Return days(dayDate)
+    End Function
+
+    ''' <summary>Adds the second week's sections after the first week's.</summary>
+    Private Shared Sub AppendPrintData(ByVal target As clPrintData, ByVal source As clPrintData)
+        If source Is Nothing Then Exit Sub
+        target.Sections.AddRange(source.Sections)
+    End Sub
+
+    Friend Shared Function GetDepartmentPerPageBox(ByVal target As Object) As CheckBox
+        Return DirectCast(target, RosterPrinting.RosterPrintForm).chkDepartmentPerPage
+    End Function
+
+    ''' <summary>The view choice is a location option, so it is stored with them.</summary>
+    Private Shared Sub SaveFormLayout(ByVal form As Object)
+        _comodSerialise.WriteLocOpts(CType(form, Form))
+    End Sub
+
+    Private Shared Function IsInDesignMode(ByVal target As uctBudget) As Boolean
+        Return target.DesignMode OrElse System.ComponentModel.LicenseManager.UsageMode = System.ComponentModel.LicenseUsageMode.Designtime
+    End Function
+
+    ''' <summary>The colours of the theme in use.</summary>
+    Private Shared Function GetSessionInstance() As clsSkin2.clTheme
+        Return Helpers2.SkinModule.CreateTheme()
+    End Function
+
+    Private Shared Sub ApplyStyleColor(ByVal style As C1.Win.C1FlexGrid.CellStyle, ByVal colour As Color)
+        style.ForeColor = colour
+    End Sub
+
+    Private Shared Sub ApplyGridFont(ByVal owner As Object, ByVal grid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal gridFont As Font, ByVal fontSize As Single)
+        FontApplier.GridStyler.ApplyGridStyle(CType(owner, Form), grid, gridFont, fontSize)
+    End Sub
+
+    Private Shared Function LoadTimesheetBase(ByVal form As Object, ByVal useRosterIfTimesheetDoesntExist As Boolean, ByVal node As Object, ByVal isWeekly As Boolean, ByVal weekStartDate As Date, ByVal group As Object, ByVal reEnableControlsOnSuccess As Boolean, ByVal switchBack As Boolean) As Object
+        Return RosterPrinting2.RosterPrintHelper.GetBaseTimesheet(form, useRosterIfTimesheetDoesntExist, node, isWeekly, weekStartDate, group, reEnableControlsOnSuccess, switchBack)
+    End Function
 End Class
 End Namespace

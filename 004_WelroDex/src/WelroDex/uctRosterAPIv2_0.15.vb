@@ -38,9 +38,9 @@ Partial Friend Class uctRosterAPIv2_0
         ' A strip one past the last filtered row appends the shift; any other strip inserts it at
         ' the index kept in its Tag.
         If miTopVisibleLine + liRow = miFilteredRowCount Then
-            mRoster.Days(App.RosterHelpers.RosterDate.AddDays(Column_To_Day)).Shifts.Add(lShift)
+            mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).Shifts.Add(lShift)
         Else
-            mRoster.Days(App.RosterHelpers.RosterDate.AddDays(Column_To_Day)).Shifts.Insert(CInt(lRosterStripAPIv2_0.Tag), lShift)
+            mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).Shifts.Insert(CInt(lRosterStripAPIv2_0.Tag), lShift)
         End If
         ' Binds the clicked strip to the new shift.
         lRosterStripAPIv2_0.ShiftRef = lShift

@@ -34,7 +34,7 @@ Partial Friend Class uctRosterAPIv2_0
             End If
         Else
             ' Offsets past the last roster day (6 weekly, 13 fortnightly) have no wage slot.
-            If GetDayOffset(Me) > IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6) Then
+            If GetCurrentDayIndex() > IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6) Then
                 Exit Sub
             End If
         End If
@@ -60,7 +60,7 @@ Partial Friend Class uctRosterAPIv2_0
             End If
         End If
 
-        staffe = CType(staffl, clStaff)
+        staffe = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(staffl)
 
         Dim ShiftWage() As Single
 
@@ -79,7 +79,7 @@ Partial Friend Class uctRosterAPIv2_0
 
             If i = -1 OrElse Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, currentStaffEntry, False, False) Then
 
-                Dim r1 As CustomisedAward = DirectCast(AwardUtilsv2_0.modAwardv2_0.GetCustomisedAward(mtshCost, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward), CustomisedAward)
+                Dim r1 As CustomisedAward = DirectCast(UseCustomisedAwardFromTimesheetOrServer(mtshCost, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward), CustomisedAward)
 
                 If RefreshCostingSubmitted Then
 
@@ -281,8 +281,8 @@ Partial Friend Class uctRosterAPIv2_0
         Else
 
             ' In day view only the selected day's wage is shown, on the label of this control.
-            If ShiftWage(GetDayOffset(Me)) <> 0 Then
-                Dim wage As Single = ShiftWage(GetDayOffset(Me))
+            If ShiftWage(GetCurrentDayIndex()) <> 0 Then
+                Dim wage As Single = ShiftWage(GetCurrentDayIndex())
                 wage += wage * (_comodFiles.GlobalSettings.Roster.PercentageBudgetLoading / 100.0F)
                 mlblShiftCost(ControlIndex).Text = Format(wage, "C")
             Else

@@ -1,3 +1,4 @@
+Imports WelroDex.CoreLookups
 Imports ObsaTo.Core
 Imports ObsaTo.BridaToDAL
 
@@ -36,7 +37,7 @@ Partial Friend Class uctRosterAPIv2_0
         End If
 
         rbAllStaffInFilter = True
-        rdDate = App.RosterHelpers.RosterDate.AddDays(DayOffset(Me))
+        rdDate = App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())
         roShift = rs.ShiftRef
 
         ' A shift with no staff leaves rbAllStaffInFilter True, so the whole shift is removed.
@@ -119,7 +120,7 @@ Partial Friend Class uctRosterAPIv2_0
                 GoTo incRTag1
             End If
 
-            mroShift(riRSTag).Tag = mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayOffset(Me))).Shifts.IndexOf(DirectCast(mroShift(riRSTag).ShiftRef, ObsaTo.Core.Roster.Shift))
+            mroShift(riRSTag).Tag = mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).Shifts.IndexOf(DirectCast(mroShift(riRSTag).ShiftRef, ObsaTo.Core.Roster.Shift))
 incRTag1:
 
         Next riRSTag

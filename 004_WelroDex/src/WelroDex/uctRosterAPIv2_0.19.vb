@@ -151,7 +151,7 @@ Partial Friend Class uctRosterAPIv2_0
 
     Protected Overridable Sub SaveSnapshotRoster()
 
-        DBConnection.SaveRosterToSnapshot(Me.ParentForm, Nothing, mRoster, App.RosterHelpers.RosterType)
+        App.RosterHelpers.SaveRoster(Me.ParentForm, Nothing, mRoster, App.RosterHelpers.RosterType)
     End Sub
 
 End Class

@@ -268,7 +268,7 @@ Partial Friend Class uctRosterAPIv2_0
             mroShift(Index).RefreshColours(bf, dfc)
             Exit Sub
         Else
-            dept = _comodFiles.StaffAPI.Item(StaffCode).SiteInfo(Cloud.Session.modSession.Username).DefaultDepartment
+            dept = GetStaffDepartment(Cloud.Session.modSession.Username, StaffCode)
             If dept <> "" Then
                 ' A default department outside the filter is shown in the colours of the first
                 ' filter department.
@@ -286,7 +286,7 @@ Partial Friend Class uctRosterAPIv2_0
         ' The button is found by name prefix plus the strip index and is recoloured only when
         ' button colour coding is on.
         If _comodFiles.GarviDex.colourCodeButtons Then
-            Dim btnShift As Button = CType(CType(GetShiftControlHost(Me), Control).Controls(StringTable.StringTable.GetMessageText(1005792) & CStr(Index)), Button)
+            Dim btnShift As Button = CType(GetShiftControlParent().Controls(StringTable.StringTable.GetMessageText(1005792) & CStr(Index)), Button)
             btnShift.BackColor = dfc
             btnShift.ForeColor = bf
         End If
@@ -320,7 +320,7 @@ Partial Friend Class uctRosterAPIv2_0
         Else
             ' By day, each row is a staff member. Rows past the filtered row count keep an empty
             ' staff code.
-            iThisDay = GetSelectedDayIndex()
+            iThisDay = GetCurrentDayIndex()
             If iThisDay <= IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6) Then
                 If miTopVisibleLine + Index < miFilteredRowCount Then
                     sStaffCode = CallByName(mroShift(Index).ShiftRef, StringTable.StringTable.GetMessageText(67442), CallType.Get)

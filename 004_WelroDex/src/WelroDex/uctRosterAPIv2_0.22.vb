@@ -230,7 +230,7 @@ Partial Friend Class uctRosterAPIv2_0
 			' Reached only when the picker was not cancelled, so a cancel neither signals a change
 			' nor saves a snapshot.
 			RaiseEvent Changed()
-			InvokeSaveSnapshot(Me)
+			SaveSnapshotRoster()
 		End If
 	End Sub
 

@@ -1,3 +1,4 @@
+Imports WelroDex.CoreLookups
 Imports C1.Win.C1Schedule
 Imports System.ServiceModel
 Imports System.Security.Authentication
@@ -52,7 +53,7 @@ Partial Friend Class uctRosterAPIv2_0
         Dim sClickedButtonStaff As String = ""
         Dim iShiftTimeDept As Integer = CInt(oClickedButton.Name.Split("_"c)(1))
 
-        Dim oRosterStrip As RosterStripAPIv2_0 = CType(spcManuallyEnteredDays.Panel2.Controls("RS_" & Convert.ToString(iShiftTimeDept)), RosterStripAPIv2_0)
+        Dim oRosterStrip As RosterStripAPIv2_0 = mroShift(iShiftTimeDept)
 
         If oRosterStrip.ShiftRef IsNot Nothing Then
             sClickedButtonStaff = CStr(oRosterStrip.ShiftRef.StaffCode)
@@ -121,7 +122,7 @@ Partial Friend Class uctRosterAPIv2_0
     Private Sub addStaffButton(ByRef rs As RosterStripAPIv2_0, ByVal ControlIndex As Integer, ByRef StaffButton As Button, ByVal StaffCode As String, ByVal DayDate As Date, ByVal Department As String)
 
         If StaffCode <> "" Then
-            rs.Department = Department
+            rs.SetDefaultDepartment(Department)
 
             Dim oExistingShift As Object = rs.ShiftRef
             Dim iIndex As Integer = CInt(rs.Tag)
@@ -163,7 +164,7 @@ Partial Friend Class uctRosterAPIv2_0
         Else
 
             ' An empty staff code clears the strip but keeps its shift and splits in the roster.
-            rs.Department = ""
+            rs.SetDefaultDepartment("")
             rs.ShiftRef.StaffCode = ""
             SetButtonToSelect(StaffButton, rs.ShiftRef.Splits.Count > 0)
 
@@ -228,7 +229,7 @@ Partial Friend Class uctRosterAPIv2_0
     End Function
     Private Sub SetButtonToSelect(ByRef StaffButton As Button, ByVal ShiftIsAssigned As Boolean)
 
-        StaffButton.Text = clsMarkers.SELECT_TEXT
+        StaffButton.Text = SELECT_TEXT
         StaffButton.TextAlign = ContentAlignment.MiddleCenter
         tipMain.SetToolTip(StaffButton, "")
 

@@ -71,7 +71,7 @@ Partial Class uctRosterAPIv2_0
                                 ' A role is looked up through the staff member's pay group. With
                                 ' no staff code, NewShift stays -1 and no leave check is made.
                                 If .StaffCode <> "" Then
-                                    NewShift = PGp.GetRole(.Splits(x).Role, RosterHelpers.CurrentStaff(GetStaffIndex(RosterHelpers.CurrentStaff, .StaffCode, True)).PayGroup)
+                                    NewShift = PGp.IndexOfRole(.Splits(x).Role, RosterHelpers.CurrentStaff(GetStaffIndex(RosterHelpers.CurrentStaff, .StaffCode, True)).PayGroup)
                                 End If
 
                                 If NewShift <> -1 Then
@@ -149,7 +149,7 @@ Partial Class uctRosterAPIv2_0
                             If .Splits(h).Role <> "" Then
 
                                 If .StaffCode <> "" Then
-                                    LeaveRole = PGp.GetRole(.Splits(h).Role, RosterHelpers.CurrentStaff(GetStaffIndex(RosterHelpers.CurrentStaff, .StaffCode, True)).PayGroup)
+                                    LeaveRole = PGp.IndexOfRole(.Splits(h).Role, RosterHelpers.CurrentStaff(GetStaffIndex(RosterHelpers.CurrentStaff, .StaffCode, True)).PayGroup)
                                 End If
 
                                 If LeaveRole <> -1 Then

@@ -119,7 +119,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         RaiseEvent Changed()
 
-        InvokeSaveSnapshot(Me)
+        SaveSnapshotRoster()
 
     End Sub
 

@@ -91,7 +91,7 @@ Partial Friend Class uctRosterAPIv2_0
 
     End Sub
 
-    Public Sub ExtCopyFromDifferent(ByVal Form As Form, ByVal IsRotating As Boolean, ByVal RotatingWeekNo As Integer, ByVal IsTemplate As Boolean, ByVal TemplateName As String, ByVal FromSimpleSalon As Boolean, ByVal StartDate As Date, ByVal ChosenDays() As Boolean, ByVal Departments As List(Of String), ByVal CopyNames As Boolean) Implements RosterForms.RosterForm.ILeaveView.ExtCopyFromDifferent, ReportLibrary.DayRosterForm.IRosterCopier.ExtCopyFromDifferent
+    Public Sub ExtCopyFromDifferent(ByVal Form As Form, ByVal IsRotating As Boolean, ByVal RotatingWeekNo As Integer, ByVal IsTemplate As Boolean, ByVal TemplateName As String, ByVal FromSimpleSalon As Boolean, ByVal StartDate As Date, ByVal ChosenDays() As Boolean, ByVal Departments As List(Of String), ByVal CopyNames As Boolean) Implements ReportLibrary.DayRosterForm.IRosterCopier.ExtCopyFromDifferent
 
         Dim CopyFrom As New Roster
         If IsRotating Then
@@ -117,7 +117,7 @@ Partial Friend Class uctRosterAPIv2_0
                     ' StartDate.
                     Dim CopyFromCloud As New Roster(mRoster.StartDate, mRoster.EndDate)
                     Dim bCouldNotRead As Boolean
-                    RosterSync2.RosterSyncHelpers.RetrieveAPIRoster(Cloud.Session.Username, CopyFromCloud, bCouldNotRead, -1, -1)
+                    RosterSync2.RosterSyncHelpers.ImportRosterFromSimpleSalon(Cloud.Session.Username, CopyFromCloud, bCouldNotRead, -1, -1)
                     If bCouldNotRead Then
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(997818), MsgBoxStyle.OkOnly, Nothing)
                         ' Leaving here disposes the overlay, and nothing is copied when the online

@@ -25,7 +25,7 @@ Partial Friend Class uctRosterAPIv2_0
         vscRoster.Minimum = 0
 
         'Get Dimensions
-        iVisibleRows = GetMaxVisibleShiftSelectorCount(If(AppSettings.ControlHelpers.CaptureInProgress, rosFlex.Height, Me.Height), True)
+        iVisibleRows = GetMaxVisibleShiftSelectorCount(If(AppSettings.ControlHelpers.CaptureInProgress, GetShiftControlParent().Height, Me.Height), True)
 
         If miFilteredRowCount < iVisibleRows + iOffset Then
             vscRoster.Visible = False

@@ -33,7 +33,7 @@ Partial Class uctRosterAPIv2_0
 
         roles = _comodMain.GetAllRoles(mpayUse)
 
-        If mbCostsShowing AndAlso _comodFiles.Access >= enumUserPerm.SEE_FINANCIALS Then
+        If mbCostsShowing AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
 
             ' A 12-point font means the cost label is hidden. This moves the hours label up once
             ' and shows the cost label. Checking the size first stops repeated refreshes from

@@ -65,7 +65,7 @@ Partial Friend Class uctRosterAPIv2_0
 
             ' mbIgnoreScroll is True only while the scroll bar is reset to the top.
             mbIgnoreScroll = True
-            ScrollBar.Value = 0
+            vscRoster.Value = 0
             mbIgnoreScroll = False
 
             btnClearDay.Visible = True

@@ -11,11 +11,11 @@ Partial Friend Class uctRosterAPIv2_0
         miFilteredRowCount += 1
 
         newShift = New Core.Roster.Shift
-        mRoster.Days(App.RosterHelpers.RosterDate.AddDays(CurrentDay)).Shifts.Add(newShift)
+        mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).Shifts.Add(newShift)
         mroShift(ControlIndex).ShiftRef = newShift
         ' Tag holds the shift's index in the day's Shifts list. It is the last index because Add
         ' appends.
-        mroShift(ControlIndex).Tag = mRoster.Days(App.RosterHelpers.RosterDate.AddDays(CurrentDay)).Shifts.Count - 1
+        mroShift(ControlIndex).Tag = mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).Shifts.Count - 1
 
         ' The next selector becomes the blank entry row. When there is none, only the scroll range
         ' is recalculated.
@@ -152,7 +152,7 @@ Partial Friend Class uctRosterAPIv2_0
         ' through Value.
         If Not Me.DesignMode AndAlso Helpers2.SkinModule.IsSkinReady Then
             Dim themepers As clsSkin2.clTheme
-            themepers = clsSkin2.CurrentTheme
+            themepers = New clsSkin2(Helpers2.SkinModule.ReadActiveColors(), Helpers2.SkinModule.DisplayStyle, False).CurrentTheme
             With Me.tbcRoster
                 For Each p1 As TabPage In Me.tbcRoster.TabPages
                     p1.ForeColor = SystemColors.ControlText

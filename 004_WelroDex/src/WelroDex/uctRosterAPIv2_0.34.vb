@@ -68,7 +68,7 @@ Partial Class uctRosterAPIv2_0
     End Sub
 
     Private Sub updChildrenPerDay_TextChanged(sender As Object, e As EventArgs) Handles updChildrenPerDay.TextChanged
-        Dim dt As Date = dtpDate.Value.AddDays(nudBabyOffset.Value)
+        Dim dt As Date = App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())
         ' The time part is stripped so the value matches the day's date key.
         dt = DateValue(dt)
         'value entered in this field should be stored in baby roster property.

@@ -1,5 +1,6 @@
 Option Explicit On
 Option Strict On
+Imports WelroDex.CoreLookups
 
 Namespace WelroDex
 Partial Friend Class uctRosterAPIv2_0

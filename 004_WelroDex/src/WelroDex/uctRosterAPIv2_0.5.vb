@@ -91,7 +91,7 @@ Partial Friend Class uctRosterAPIv2_0
 
             For i As Integer = 0 To _comodFiles.StaffAPI.Items.Count - 1
                 Dim shift As Roster.Shift = New Roster.Shift
-                shift.StaffCode = _comodFiles.StaffAPI.Items(i)
+                shift.StaffCode = _comodFiles.StaffAPI.Items(i).Code
                 TmpRoster.Days(App.RosterHelpers.RosterDate).Shifts.Add(shift)
             Next
 

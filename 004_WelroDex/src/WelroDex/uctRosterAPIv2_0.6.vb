@@ -27,7 +27,7 @@ Partial Friend Class uctRosterAPIv2_0
         Dim iRow As Integer
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            SHIFT_SELECTOR_WIDTH = CType(GetShiftControlHost(Me), Control).Width - SHIFT_SELECTOR_WIDTH_OFFSET
+            SHIFT_SELECTOR_WIDTH = GetShiftControlParent().Width - SHIFT_SELECTOR_WIDTH_OFFSET
             ' Controls 984 pixels tall or more get the large selector height, and shorter ones get
             ' the small height.
             SHIFT_SELECTOR_HEIGHT = If(Me.Height >= 984, NEW_LOOK_LARGE_SHIFT_SELECTOR_HEIGHT, NEW_LOOK_SMALL_SHIFT_SELECTOR_HEIGHT)
@@ -38,7 +38,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         ' The row count is taken from the same control that set the width: the host in capture
         ' mode, or this control otherwise.
-        MAX_SHIFT_SELECTOR_COUNT = GetMaxVisibleShiftSelectorCount(If(AppSettings.ControlHelpers.CaptureInProgress, CType(GetShiftControlHost(Me), Control).Height, Me.Height), False)
+        MAX_SHIFT_SELECTOR_COUNT = GetMaxVisibleShiftSelectorCount(If(AppSettings.ControlHelpers.CaptureInProgress, GetShiftControlParent().Height, Me.Height), False)
         SHIFT_SELECTOR_COUNT = MAX_SHIFT_SELECTOR_COUNT
 
         ' These arrays are sized to the maximum visible row count before the by-employee view may
@@ -64,7 +64,7 @@ Partial Friend Class uctRosterAPIv2_0
         GetShiftControlParent().Controls.Clear()
 
         vscRoster = New VScrollBar
-        vscRoster.Parent = CType(GetShiftControlHost(Me), Control)
+        vscRoster.Parent = GetShiftControlParent()
 
         If mbRosterByEmployee Then
             ' In the by-employee view each row is a day, so this is 7 or 14 rows, capped at what

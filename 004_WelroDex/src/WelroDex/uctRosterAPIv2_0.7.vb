@@ -24,14 +24,14 @@ Namespace WelroDex
             Dim iXPos As Integer = 0
 
             If AppSettings.ControlHelpers.CaptureInProgress Then
-                iXPos = mpnlSelectShift.Width - scbShifts.Width
-                scbShifts.SetBounds(iXPos, FIRST_SHIFT_SELECTOR_TOP, 0, mpnlSelectShift.Height - FIRST_SHIFT_SELECTOR_TOP, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Height)
+                iXPos = GetShiftControlParent().Width - vscRoster.Width
+                vscRoster.SetBounds(iXPos, FIRST_SHIFT_SELECTOR_TOP, 0, GetShiftControlParent().Height - FIRST_SHIFT_SELECTOR_TOP, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Height)
 
             Else
                 iXPos = DirectCast(GetRosterTabControl(Me), Control).Width - NEW_LOOK_SMALL_SHIFT_SELECTOR_HEIGHT
                 ' Width 0 is ignored because Width is not among the specified bounds. Example: 5
                 ' selectors, height 26 and padding 4 give 4 * 29 = 116 pixels.
-                scbShifts.SetBounds(iXPos, FIRST_SHIFT_SELECTOR_TOP, 0, (SHIFT_SELECTOR_COUNT - 1) * (SHIFT_SELECTOR_HEIGHT + SHIFT_SELECTOR_PADDING - 1), BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Height)
+                vscRoster.SetBounds(iXPos, FIRST_SHIFT_SELECTOR_TOP, 0, (SHIFT_SELECTOR_COUNT - 1) * (SHIFT_SELECTOR_HEIGHT + SHIFT_SELECTOR_PADDING - 1), BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Height)
             End If
 
         End Sub

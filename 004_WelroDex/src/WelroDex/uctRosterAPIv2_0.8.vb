@@ -128,9 +128,9 @@ Partial Friend Class uctRosterAPIv2_0
         '------------------
         mroShift(ControlIndex) = New RosterStripAPIv2_0(shiftOdd, GetType(frmStaffSelect_API), GetDateOfRosterColToBeDisplayed(ControlIndex), _
                                                         bhRightNow.Span, 6, bhRightNow.BlockLength, LocOpts.MinShiftMinutes, bhRightNow.BlockLength, _
-                                                        AllRoleNamesAPIv2_0(False, mpayUse), _
-                                                        AllRoleTextColoursAPIv2_0(False, mpayUse), AllRoleFillColoursAPIv2_0(False, mpayUse), AllDeptNames, _
-                                                        AllDeptFillColours, IIf(mbRosterByEmployee, wc.RESOURCE_DRIVER_STATUS, wc.RESOURCE_DRIVER_STAFF), _
+                                                        AllRoleNamesAPIv2_0(False, mpayUse, False, DayIndexOfRosterCol(ControlIndex)), _
+                                                        AllRoleTextColoursAPIv2_0(False, mpayUse, False, DayIndexOfRosterCol(ControlIndex)), AllRoleFillColoursAPIv2_0(False, mpayUse, False, DayIndexOfRosterCol(ControlIndex)), AllDeptNames, AllDeptTextColours(), _
+                                                        AllDeptFillColours, IIf(mbRosterByEmployee, RESOURCE_DRIVER_STATUS, RESOURCE_DRIVER_STAFF), _
                                                         LocOpts.MinShiftMinutes, Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftTextColour), Color.FromArgb(_comodFiles.Colours.Standard.StandardShiftFillColour), _
                                                         Color.FromArgb(_comodFiles.Colours.Standard.ErrorShiftTextColour), Color.FromArgb(_comodFiles.Colours.Standard.ErrorShiftFillColour), GlobalSettings.Roster.AllowRosterUntilCloseOrRequired, _
                                                         Not mbRosterByEmployee, Not mbRosterByEmployee, Not mbRosterByEmployee, New Func(Of Integer)(AddressOf Me.ReadLastInsertIntoMinutes), _

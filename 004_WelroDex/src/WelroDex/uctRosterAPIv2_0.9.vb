@@ -11,7 +11,7 @@ Partial Friend Class uctRosterAPIv2_0
     Implements ReportLibrary.DayRosterForm.IRosterCopier
 
 
-    Public Sub ExtSend(ByVal SendByDepartment As Boolean, ByVal TwoPagesWide As Boolean, Optional ByVal PassedForm As Form = Nothing, Optional ByVal deptList As List(Of String) = Nothing, Optional ByVal ForceShowDepartmentOptions As Boolean = False) Implements RosterUi.RosterControls.RosterControl.ExtSend
+    Public Sub ExtSend(ByVal SendByDepartment As Boolean, ByVal TwoPagesWide As Boolean, Optional ByVal PassedForm As Form = Nothing, Optional ByVal deptList As List(Of String) = Nothing, Optional ByVal ForceShowDepartmentOptions As Boolean = False) Implements RosterUi.RosterControls.RosterControl.ExtSend, RosterForms.RosterForm.ILeaveView.ExtSend
         Dim Week1 As New clPrintData
         Dim Week2 As New clPrintData
 
@@ -121,7 +121,7 @@ Partial Friend Class uctRosterAPIv2_0
         End If
     End Sub
 
-    Public Sub populateLeave() Implements RosterUi.RosterControls.RosterControl.populateLeave
+    Public Sub populateLeave() Implements RosterUi.RosterControls.RosterControl.populateLeave, RosterForms.RosterForm.ILeaveView.populateLeave
         Dim FirstDate As DateTime = App.RosterHelpers.RosterDate
         ' The end date is inclusive. Adding 13 days gives a 14-day fortnight, and adding 6 gives a
         ' 7-day week.
@@ -153,7 +153,7 @@ Partial Friend Class uctRosterAPIv2_0
         If mRoster Is Nothing Then Exit Sub
 
         If mbRosterByEmployee Then
-            If tbcRoster.SelectedTab Is Nothing AndAlso Not (AppSettings.ControlHelpers.CaptureInProgress AndAlso NewLookDayStrip().NumOfDays > 0) Then
+            If tbcRoster.SelectedTab Is Nothing AndAlso Not (AppSettings.ControlHelpers.CaptureInProgress AndAlso NewLookDayStrip().ItemCount > 0) Then
                 Exit Sub
             End If
             If tbcRoster.SelectedTab.Name = tabHours.Name Then

@@ -161,7 +161,7 @@ Partial Class uctRosterAPIv2_0
 
 
     Protected mbChangedForNewLook As Boolean
-    Protected mEightOrFourWeekBaseTS As New EightFourTwoWeekBaseTS
+    Protected mEightOrFourWeekBaseTS As New AwardUtilsv2_0.modAPIAwardv2_0.EightFourTwoWeekBaseTS
 
     Protected mRoster As ObsaTo.Core.Roster
 
@@ -246,6 +246,201 @@ Partial Class uctRosterAPIv2_0
     Friend Shared Function IsSystemEngineerAccess(ByVal access As Object) As Boolean
         Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
+
+#Region "ILeaveView members the roster view answers for itself"
+    ' The roster editor (RosterForms2.RosterEditor) overrides these with the copies of the roster it
+    ' keeps; this control on its own works on the roster it was given (mRoster).
+
+    Public Overridable Function IsPublished() As Boolean Implements RosterForms.RosterForm.ILeaveView.IsPublished
+        If mRoster Is Nothing Then Return False
+        Return RosterUtilsv2_0.modAPIRosterv2_0.Published(mRoster)
+    End Function
+
+    ''' <summary>
+    ''' This control keeps no copy of the roster as it was read, so a change is what its own
+    ''' change flag (ChangedForNewLook) records.
+    ''' </summary>
+    Public Overridable Function IsShiftsChanged() As Boolean Implements RosterForms.RosterForm.ILeaveView.IsShiftsChanged
+        Return mbChangedForNewLook
+    End Function
+
+    ''' <summary>
+    ''' Normal rosters only: True at the first shift whose staff member starts after the roster
+    ''' ends, with the staff member and day described in sConflictList.
+    ''' </summary>
+    Public Overridable Function CheckStaffStartAfter(ByRef sConflictList As String) As Boolean Implements RosterForms.RosterForm.ILeaveView.CheckStaffStartAfter
+        If mRoster Is Nothing OrElse App.RosterHelpers.RosterType <> modEnums.enumRosterType.NORMAL_ROSTER Then Return False
+
+        Dim rosterEnd As Date = mRoster.EndDate
+        For dayIndex As Integer = 0 To mRoster.Days.Count - 1
+            Dim dayDate As Date = mRoster.Days.Keys(dayIndex)
+            Dim rosterDay As ObsaTo.Core.Roster.Day = mRoster.Days(dayDate)
+            For shiftIndex As Integer = 0 To rosterDay.Shifts.Count - 1
+                Dim staffIndex As Integer = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(_comodFiles.StaffAPI, rosterDay.Shifts(shiftIndex).StaffCode, True)
+                If staffIndex = -1 Then Continue For
+                Dim staffItem As ObsaTo.Core.StaffListItem = _comodFiles.StaffAPI.Items(staffIndex)
+                If StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.WillStartAfter(staffItem, rosterEnd) Then
+                    sConflictList = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(Cloud.Session.modSession.Username, staffItem,
+                                        Not _comodFiles.LocOpts.ShowSurnameLast, True, _comodMain.UsingXero(False), _comodMain.IsPayroll()) &
+                                    " starts on " & Format(staffItem.StartDate.Value, "d") &
+                                    " but is rostered on " & Format(dayDate, "d")
+                    Return True
+                End If
+            Next
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Writes the roster of the current type. Without a copy as read, the whole roster is sent as
+    ''' changed (the write then takes the roster period from the start date).
+    ''' </summary>
+    Public Overridable Function SaveRoster() As Boolean Implements RosterForms.RosterForm.ILeaveView.SaveRoster
+        If mRoster Is Nothing Then Return False
+        Dim noOriginal As ObsaTo.Core.Roster = Nothing
+        Dim saved As Boolean
+        Me.Cursor = Cursors.WaitCursor
+        Try
+            Select Case App.RosterHelpers.RosterType
+                Case modEnums.enumRosterType.TEMPLATE
+                    saved = _comodSerialise.WriteTemplate(Me.ParentForm, App.RosterHelpers.RosterDate, App.RosterHelpers.DepartmentFilter, Nothing, Nothing, True,
+                                                          _comodFiles.StaffAPI, noOriginal, mRoster, Nothing, True, False, True)
+                Case modEnums.enumRosterType.ROTATING_ROSTER
+                    saved = _comodSerialise.WriteRotatingRoster(Me.ParentForm, App.RosterHelpers.RosterDate, App.RosterHelpers.RotationWeek2, Nothing, Nothing, True,
+                                                                _comodFiles.StaffAPI, noOriginal, mRoster, Nothing, True, False, True)
+                Case Else
+                    saved = _comodSerialise.WriteRoster(Me.ParentForm, App.RosterHelpers.RosterDate, Nothing, Nothing, True,
+                                                        _comodFiles.StaffAPI, noOriginal, mRoster, Nothing, True, False, True)
+            End Select
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+        If saved Then mbChangedForNewLook = False
+        Return saved
+    End Function
+
+    ''' <summary>
+    ''' The roster form's copy call: the same ten values, in the same order, as the day-roster
+    ''' copier's ExtCopyFromDifferent takes.
+    ''' </summary>
+    Private Sub CopyFromDifferentRoster(ByVal ow As Form, ByVal PasteAll As Boolean, ByVal TabIndex As Integer, ByVal OnlyBlankShifts As Boolean, Optional ByVal DepartmentFilter As String = "*", Optional Append As Boolean = False, Optional NewDate As Date = Nothing, Optional Daysofweek() As Boolean = Nothing, Optional Deptfilter2 As List(Of String) = Nothing, Optional PasteAcrossWeeks As Boolean = False) Implements RosterForms.RosterForm.ILeaveView.ExtCopyFromDifferent
+        ExtCopyFromDifferent(ow, PasteAll, TabIndex, OnlyBlankShifts, DepartmentFilter, Append, NewDate, Daysofweek, Deptfilter2, PasteAcrossWeeks)
+    End Sub
+#End Region
+
+#Region "Helpers the roster view's own code calls"
+
+    ' Names and starting texts of the per-row total labels built in CreateShiftSelector. The
+    ' totals are cleared to "" when there is nothing to show, so they start out blank.
+    Private Const c_sDATE_NAME As String = "lblDate_"
+    Private Const c_sDEFAULT_DATE_TEXT As String = ""
+    Private Const c_sSHIFT_HOURS_NAME As String = "lblShiftHours_"
+    Private Const c_sDEFAULT_SHIFT_HOURS_TEXT As String = ""
+    Private Const c_sSHIFT_COST_NAME As String = "lblShiftCost_"
+    Private Const c_sDEFAULT_TIME_COST_TEXT As String = ""
+
+    ' The strip's action menu text (shown only in the by-day view, where it removes the shift).
+    Private Const RESOURCE_DRIVER_STAFF As String = "Remove Shift"
+    Private Const RESOURCE_DRIVER_STATUS As String = "Clear Day"
+
+    ''' <summary>Colours of the hours summary list; the totals match the pays view's.</summary>
+    Private NotInheritable Class msColours
+        Private Sub New()
+        End Sub
+        Public Shared ReadOnly clHoursSummaryTotalBackColour As Color = Color.DarkSeaGreen
+    End Class
+
+    ''' <summary>The flat (dark rebrand) look, where staff and qualification buttons take white text.</summary>
+    Private ReadOnly Property UCTFlatLook As Boolean
+        Get
+            Return modRebrand.ENABLE_REBRAND AndAlso _comodMain.UseRebrandDarkMode()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The roster day a strip row shows: in the by-employee view each row is a day of the period,
+    ''' otherwise every row is on the selected day.
+    ''' </summary>
+    Private Function DayIndexOfRosterCol(ByVal ControlIndex As Integer) As Integer
+        Return If(mbRosterByEmployee, ControlIndex, GetCurrentDayIndex())
+    End Function
+
+    Private Function GetDateOfRosterColToBeDisplayed(ByVal ControlIndex As Integer) As Date
+        Return App.RosterHelpers.RosterDate.AddDays(DayIndexOfRosterCol(ControlIndex))
+    End Function
+
+    ''' <summary>The strips ask for a shift through an Object reference; this hands them the roster shift.</summary>
+    Private Sub ResolveNewShift(ByVal Sender As Object, ByRef ShiftRef As Object)
+        Dim newShift As ObsaTo.Core.Roster.Shift = Nothing
+        RosterStrip_GetNewShiftRef(Sender, newShift)
+        ShiftRef = newShift
+    End Sub
+
+    Private Shared Function ConvertOldPayGroup(ByVal payGroup As clGroups.clPayGroup) As ObsaTo.Core.PayGroup
+        Return PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(payGroup)
+    End Function
+
+    ''' <summary>Index of the staff member's shift on a costing timesheet day, or -1.</summary>
+    Private Shared Function GetShiftIndex(ByVal day As ObsaTo.Core.Timesheet.Day, ByVal staffCode As String) As Integer
+        Return TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(day, staffCode)
+    End Function
+
+    ''' <summary>Index of the staff member's shift on a roster day, or -1.</summary>
+    Private Shared Function FindStaffShiftIndex(ByVal day As ObsaTo.Core.Roster.Day, ByVal staffCode As String) As Integer
+        Return Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(day, staffCode)
+    End Function
+
+    Private Shared Function FindShiftIndex(ByVal day As ObsaTo.Core.Roster.Day, ByVal staffCode As String) As Integer
+        Return Rostering.Calculations.RosterCalculations2.IndexOfShiftByStaff(day, staffCode)
+    End Function
+
+    Private Shared Sub RemoveShiftAt(ByVal shifts As ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Shift), ByVal index As Integer)
+        shifts.RemoveAt(index)
+    End Sub
+
+    ''' <summary>
+    ''' A new split on another roster day: same times of day, department, role, end type and
+    ''' allowances, shifted by the days between the two dates.
+    ''' </summary>
+    Private Shared Function MoveSplitToNewDay(ByVal split As ObsaTo.Core.Roster.Split, ByVal fromDay As Date, ByVal toDay As Date) As ObsaTo.Core.Roster.Split
+        Dim offset As TimeSpan = toDay.Date - fromDay.Date
+        Dim moved As New ObsaTo.Core.Roster.Split
+        moved.StartTime = split.StartTime.Add(offset)
+        moved.EndTime = split.EndTime.Add(offset)
+        moved.Department = split.Department
+        moved.Role = split.Role
+        moved.EndShiftType = split.EndShiftType
+        If split.Opt IsNot Nothing Then moved.Opt = New List(Of ObsaTo.Core.OptAllowance.Input)(split.Opt)
+        Return moved
+    End Function
+
+    Private Shared Function PeriodContainsTime(ByVal period As clPeriod, ByVal time As clTime, ByVal includeBounds As Boolean) As Boolean
+        Return period.Contains(time, includeBounds)
+    End Function
+
+    ''' <summary>The staff member's department on the site, used for a split given none.</summary>
+    Private Shared Function GetStaffDepartment(ByVal siteCode As String, ByVal staffCode As String) As String
+        Return RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(siteCode, staffCode)
+    End Function
+
+    ''' <summary>Whether user access is limited to departments (otherwise any department may be cleared).</summary>
+    Private Shared Function IsAccessControlEnabled(ByVal access As clAccess) As Boolean
+        Return access.RestrictDepartments
+    End Function
+
+    ''' <summary>
+    ''' Overnight shifts can only occur when the business hours run past midnight, i.e. end after
+    ''' 24:00 or before they start.
+    ''' </summary>
+    Private Shared Function CheckBusinessHoursSpan(ByVal settings As clGarviDexSettings) As Boolean
+        Dim span As clPeriod = settings.BusinessHours.Span
+        Return span.EndTime.MinutesSinceMidnight > 24 * 60 OrElse span.EndTime < span.StartTime
+    End Function
+
+    Private Shared Function GetExclamationIcon() As Image
+        Return AppResources.ImageResources.ExclamationTransparentSmall
+    End Function
+#End Region
 End Class
 
 End Namespace

@@ -23,7 +23,7 @@ Partial Public Class uctSales
         ' The line's own name is shown only when departments exist and site-level sales are split
         ' by department. Otherwise the generic label is used.
         If _comodFiles.GarviDex.Departments.Count > 0 AndAlso _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
-            line.Add(String.Format("{0} ({1})", SalesData(SalesIndex).Name, SALES_TXT))
+            line.Add(String.Format("{0} ({1})", SalesData(SalesIndex).DepartmentName, SALES_TXT))
         Else
             line.Add(String.Format(My.Resources.KPA_COLUMN_NAME, SALES_TXT))
         End If

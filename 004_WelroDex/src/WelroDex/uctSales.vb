@@ -309,5 +309,49 @@ Partial Public Class uctSales
     Friend Shared Function CountValues(ByVal list As Object) As Integer
         Return DirectCast(list, ICollection).Count
     End Function
+
+    ''' <summary>Styles the sales grid again after it is resized (new look).</summary>
+    Private Sub NewLookAdjustGridSize(ByVal sender As Object, ByVal e As EventArgs)
+        RemoveHandler CType(grdSales, C1.Win.C1FlexGrid.C1FlexGrid).SizeChanged, AddressOf NewLookAdjustGridSize
+        NewLookSetGridStyle()
+        AddHandler CType(grdSales, C1.Win.C1FlexGrid.C1FlexGrid).SizeChanged, AddressOf NewLookAdjustGridSize
+    End Sub
+
+    Friend Shared Function CheckSecondWeekOfFortnight(ByVal isFortnightly As Boolean, ByVal startDate As Date, ByVal startDateOfFirstTimesheet As Date) As Boolean
+        Return _comodMain.IsSecondWeekOfFortnight(isFortnightly, startDate, startDateOfFirstTimesheet)
+    End Function
+
+    ''' <summary>The timesheet of the week starting on the date (empty when there is none).</summary>
+    Friend Shared Function GetRosterForWeek(ByVal form As Form, ByVal weekStart As Date, ByVal emptyOnFailure As Boolean) As Object
+        Return App.RosterHelpers.GetSubmittedForPrinting(form, weekStart, emptyOnFailure)
+    End Function
+
+    Friend Shared Function WillStartAfter(ByVal staffEntry As Object, ByVal afterDate As Date) As Boolean
+        Return DirectCast(staffEntry, clStaff.Entry).WillStartAfter(afterDate)
+    End Function
+
+    Friend Shared Function ConvertToLegacyPayGroup(ByVal payGroup As ObsaTo.Core.PayGroup) As Object
+        Return PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertToOldPayGroupFormat(payGroup)
+    End Function
+
+    Friend Shared Sub SetTotalBudgetWagesBox(ByVal target As Object, ByVal box As NumericUpDown)
+        DirectCast(target, uctSales).updTotalBudgetWages = box
+    End Sub
+
+    ''' <summary>Whether the text can be read as a number.</summary>
+    Friend Shared Function PossibleNumber(ByVal text As Object) As Boolean
+        Return IsNumeric(text)
+    End Function
+
+    ''' <summary>The number in the text; 0 when the text is not a number.</summary>
+    Friend Shared Function CheckNumericOnly(ByVal text As Object) As Double
+        If IsNumeric(text) Then Return CDbl(text)
+        Return 0
+    End Function
+
+    ''' <summary>Shows the print form over this control.</summary>
+    Friend Shared Sub OpenReportNew(ByVal printForm As Form, ByVal owner As IWin32Window)
+        printForm.ShowDialog(owner)
+    End Sub
 End Class
 End Namespace

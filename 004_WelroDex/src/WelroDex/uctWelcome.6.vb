@@ -22,7 +22,7 @@ Partial Friend Class uctWelcome
     Dim LastRosterPos As Integer, RosterPos As Integer, RosterDate As DateTime, RosterButton As Button
 
     ' A skinned control builds itself through ReloadSkinned, so nothing below runs in that case.
-    If FormTools.FormHelpers.IsSkinReady Then
+    If Helpers2.SkinModule.IsSkinReady Then
       ReloadSkinned()
       Exit Sub
     End If
@@ -96,7 +96,7 @@ Partial Friend Class uctWelcome
     For RosterPos = 0 To LastRosterPos
       ' At most six roster buttons are made here. Any further rosters are reached through the
       ' scrollbar added when there are more than six.
-      If Not FormTools.FormHelpers.IsSkinReady AndAlso RosterPos > 5 Then Exit For
+      If Not Helpers2.SkinModule.IsSkinReady AndAlso RosterPos > 5 Then Exit For
 
       RosterDate = CDate(Rosters(RosterPos))
       ' Each row sits 63 pixels below the one before, and row 0 starts one step under the fixed
@@ -109,7 +109,7 @@ Partial Friend Class uctWelcome
       RosterButton.ForeColor = Color.Green
 
       ' A finalised roster is shown as black text on green, the reverse of the normal green text.
-      If _comodFiles.FinalisedRosters IsNot Nothing AndAlso _comodFiles.FinalisedRosters.Contains(CDate(RosterButton.Tag)) Then
+      If _comodFiles.FinalisedRosters IsNot Nothing AndAlso _comodFiles.FinalisedRosters.ContainsDate(CDate(RosterButton.Tag)) Then
         RosterButton.BackColor = Color.Green
         RosterButton.ForeColor = Color.Black
       End If

@@ -57,7 +57,7 @@ Partial Friend Class uctWelcome
             weekStart = CType(RosterFileDates(vsb.Value - 2), Date)
             ' The end date is the last day of the period, so it adds 6 or 13 days, not 7 or 14.
             addWeekStart = weekStart.AddDays(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
-            btn.Text = Format(weekStart, "d") & " - " & Format(addWeekStart, "d") & vbNewLine & GetWeekText(weekStart)
+            btn.Text = Strings.Format(weekStart, "d") & " - " & Strings.Format(addWeekStart, "d") & vbNewLine & GetWeekText(weekStart)
             btn.Tag = weekStart
             btn.BackColor = SystemColors.Control
             btn.ForeColor = Color.Green
@@ -93,7 +93,7 @@ Partial Friend Class uctWelcome
 
             weekStart = CType(RosterFileDates(x), Date)
             addWeekStart = weekStart.AddDays(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
-            btn.Text = Format(weekStart, "d") & " - " & Format(addWeekStart, "d") & vbNewLine & GetWeekText(weekStart)
+            btn.Text = Strings.Format(weekStart, "d") & " - " & Strings.Format(addWeekStart, "d") & vbNewLine & GetWeekText(weekStart)
             btn.Tag = weekStart
             btn.BackColor = SystemColors.Control
             btn.ForeColor = Color.Green
@@ -180,7 +180,7 @@ Partial Friend Class uctWelcome
 
         ' When Access is set, a confirmed skin preview only raises ChangeTheme_Clicked, and the
         ' format switch below is skipped.
-        If _comodFiles.Access Then
+        If _comodFiles.Access IsNot Nothing Then
             If Global.Helpers2.SkinModule.ShowSkinPreview(Me.Parent) Then RaiseEvent ChangeTheme_Clicked()
             Exit Sub
         End If
@@ -240,7 +240,7 @@ Partial Friend Class uctWelcome
     End Sub
 
     Private Sub btnAbout_Click(sender As Object, e As EventArgs)
-        Dim x As New Global.SkinLibrary.AboutForm()
+        Dim x As New Global.AboutDialogs.AboutForm()
         ShowMDIChild(x, Me)
     End Sub
     Private Sub btnHelp_Click(sender As Object, e As EventArgs)

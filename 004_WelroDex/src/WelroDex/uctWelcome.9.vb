@@ -24,7 +24,7 @@ Partial Friend Class uctWelcome
             AvailabilityButton.TextAlign = ContentAlignment.MiddleCenter
             uctwelcome_tooltip.SetToolTip(LeaveButton, StringResources2.StringTable.GetMessageText(1012712))
             uctwelcome_tooltip.SetToolTip(AvailabilityButton, StringResources2.StringTable.GetMessageText(1012814))
-            Dim sel_site As cls_WlCustomerSitesList = CType(GetSportalSite(GetSiteCodeForSportal()), cls_WlCustomerSitesList)
+            Dim sel_site As cls_WlCustomerSitesList = modSportal.GetSportalSiteRec(GetSiteCodeForSportal())
             If sel_site.SiteIsLive = StringResources2.StringTable.GetMessageText(12138) Then
                 ' Request type 3 is queried for the combined leave form, otherwise type 1.
                 Dim requestType As Integer = 3

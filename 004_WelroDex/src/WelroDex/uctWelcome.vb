@@ -136,5 +136,62 @@ Partial Class uctWelcome
     Friend Shared Function IsUserPermitted(ByVal access As Object, ByVal action As Global.WelroDex.enumUserPerm) As Boolean
         Return Global.WelroDex.frmRGMultiSiteTimeSheet.IsActionAllowed(access, action)
     End Function
+
+    ' Helpers for the welcome screen's own code.
+
+    ''' <summary>The colour theme chosen for this session.</summary>
+    Private Shared Function GetCurrentThemeColors() As clsSkin2.ethemeColors
+        Return Helpers2.SkinModule.ResolveColorScheme()
+    End Function
+
+    ''' <summary>The theme colour that follows LastPanelColor, so each panel gets its own range.</summary>
+    Private Shared Function GetNextPanelColor(ByVal skin As clsSkin2, ByVal lastPanelColor As Integer) As clsSkin2.ethemeColors
+        Return skin.NextPanelColor(lastPanelColor)
+    End Function
+
+    ''' <summary>The designer's background picture, whose image backs the screen.</summary>
+    Friend Shared Function GetBackgroundPicture(ByVal target As Object) As Object
+        Return DirectCast(target, uctWelcome).picBG
+    End Function
+
+    ''' <summary>Lays the screen out once its controls have been rebuilt.</summary>
+    Private Shared Sub ApplyPendingLayout(ByVal target As Control)
+        target.ResumeLayout(True)
+    End Sub
+
+    Private Shared Function IsLeaveBookingEnabled() As Boolean
+        Return _comodMain.gLeaveBookingEnabled()
+    End Function
+
+    Private Shared Function IsSitePortalLive(ByVal siteCode As String) As Boolean
+        Return modSportal.SitePortalIsLive(siteCode)
+    End Function
+
+    ''' <summary>Buttons are flattened across the whole welcome screen.</summary>
+    Private Shared Function GetFlattenTarget(ByVal target As uctWelcome) As Object
+        Return target
+    End Function
+
+    Private Shared Function HasFinalisedRosterDate(ByVal finalised As clFinalisedRosters, ByVal rosterStart As Date) As Boolean
+        Return finalised.ContainsDate(rosterStart)
+    End Function
+
+    Private Shared Function HasFinalisedTemplate(ByVal finalised As clFinalisedRosters, ByVal templateName As String) As Boolean
+        Return finalised.ContainsTemplate(templateName)
+    End Function
+
+    ''' <summary>
+    ''' Opens a form from the welcome screen: as a child window when its form is an MDI container,
+    ''' otherwise as a dialog over that form.
+    ''' </summary>
+    Private Shared Sub ShowMDIChild(ByVal child As Form, ByVal host As Control)
+        Dim owner As Form = If(host Is Nothing, Nothing, host.FindForm())
+        If owner IsNot Nothing AndAlso owner.IsMdiContainer Then
+            child.MdiParent = owner
+            child.Show()
+        Else
+            child.ShowDialog(owner)
+        End If
+    End Sub
 End Class
 End Namespace

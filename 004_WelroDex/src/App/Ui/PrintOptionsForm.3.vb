@@ -20,7 +20,7 @@ Partial Friend Class PrintOptionsForm
             Case modEnums.enmLastSelectedPrintTS.PRINT_BY_PAY_GROUP
                 Me.rdoPrintByPayGroup.Checked = True
             Case modEnums.enmLastSelectedPrintTS.PRINT_BY_DEPARTMENT
-                Me.rdoPrintByDept.Checked = True
+                Me.rdoPrintHoursByDepartment.Checked = True
             Case modEnums.enmLastSelectedPrintTS.PRINT_DETAILED
                 Me.rdoPrintDetailedComparison.Checked = True
 
@@ -45,9 +45,9 @@ Partial Friend Class PrintOptionsForm
 
         Submitted = New clSubmitted
 
-        ' A date must be selected in lvwDates, or SelectedItems(0) throws; its Tag must hold a
+        ' A date must be selected in WeeksList, or SelectedItems(0) throws; its Tag must hold a
         ' Date.
-        Dim lvwSelectedDate As ListViewItem = Me.lvwDates.SelectedItems(0)
+        Dim lvwSelectedDate As ListViewItem = Me.WeeksList.SelectedItems(0)
         dtDateSelected = lvwSelectedDate.Tag
 
         Timesheet = Nothing
@@ -57,13 +57,13 @@ Partial Friend Class PrintOptionsForm
         ' Submitted is rebuilt from the Timesheet read above, so the read must run first.
         Submitted = WelroDex.TimesheetUtilsv2_0.ConvertToclSubmittedForPrinting(dtDateSelected, Timesheet, False, cErr)
 
-        If Me.rdoPrintByDept.Checked Then
+        If Me.rdoPrintHoursByDepartment.Checked Then
 
             ' The payroll flag is True only for the WageLink, WageLink department, e-payroll CSV,
             ' XML and XML departments formats. This call differs from the default branch only in
             ' the fifth literal flag, which is True here.
-            _printData = modConvertToPrintableData.ConvertSubmittedTimesheetData(Me, Me.SelectedStaff, dtDateSelected, Submitted, Me.rdoPrintByDept.Checked, Me.rdoPrintByPayGroup.Checked, bIgnoreHrsPerDay, LocOpts.Time.Submitting.ShowDollarsIntimesheet, GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK_DEPARTMENT_XMLS _
-                                                                                        OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.E_PAYROLL_CSV OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML_DEPARTMENTS, LocOpts.ShowSurnameLast, SelectedSite.FullSiteName, _comodFiles.Access.USE_ACCESS(enumUserPerm.SEE_FINANCIALS),
+            _printData = modConvertToPrintableData.ConvertSubmittedTimesheetData(Me, Me.SelectedStaff, dtDateSelected, Submitted, Me.rdoPrintHoursByDepartment.Checked, Me.rdoPrintByPayGroup.Checked, bIgnoreHrsPerDay, LocOpts.Time.Submitting.ShowDollarsIntimesheet, GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK_DEPARTMENT_XMLS _
+                                                                                        OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.E_PAYROLL_CSV OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML_DEPARTMENTS, LocOpts.ShowSurnameLast, SelectedSite.FullSiteName, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS),
                                                                                         True, True, True, True, True, _comodFiles.GlobalSettings.HrsAndCodesOnTSSummary, False, _comodFiles.GlobalSettings.PayGroupOnTSSummary)
 
         ElseIf Me.rdoPrintDetailedComparison.Checked Then
@@ -92,16 +92,16 @@ Partial Friend Class PrintOptionsForm
 
             ' The rosters used for printing are rebuilt from the 2.1 API rosters that ReadRoster
             ' filled, replacing the clRoster objects passed to it.
-            udtRoster = WelroDex.TimesheetUtilsv2_0.ConvertAPIV2_0RosterTOclRoster(dtDateSelected, APIRoster)
-            udtRosterNext = WelroDex.TimesheetUtilsv2_0.ConvertAPIV2_0RosterTOclRoster(dtDateSelected.AddDays(7), APIRosterNext)
+            udtRoster = WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(dtDateSelected, APIRoster)
+            udtRosterNext = WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(dtDateSelected.AddDays(7), APIRosterNext)
 
             _printData = BuildPrintData(SelectedSite.FullSiteName, dtDateSelected, Submitted, udtClock, udtClockNext, udtRoster, udtRosterNext)
 
         Else
 
             'new style all data available. Print out what you wish. Show all behaves the same straight UI
-            _printData = modConvertToPrintableData.ConvertSubmittedTimesheetData(Me, Me.SelectedStaff, dtDateSelected, Submitted, Me.rdoPrintByDept.Checked, Me.rdoPrintByPayGroup.Checked, bIgnoreHrsPerDay, LocOpts.Time.Submitting.ShowDollarsIntimesheet, GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK_DEPARTMENT_XMLS _
-                                                                                        OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.E_PAYROLL_CSV OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML_DEPARTMENTS, LocOpts.ShowSurnameLast, SelectedSite.FullSiteName, _comodFiles.Access.USE_ACCESS(enumUserPerm.SEE_FINANCIALS),
+            _printData = modConvertToPrintableData.ConvertSubmittedTimesheetData(Me, Me.SelectedStaff, dtDateSelected, Submitted, Me.rdoPrintHoursByDepartment.Checked, Me.rdoPrintByPayGroup.Checked, bIgnoreHrsPerDay, LocOpts.Time.Submitting.ShowDollarsIntimesheet, GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.WAGELINK_DEPARTMENT_XMLS _
+                                                                                        OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.E_PAYROLL_CSV OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML OrElse GarviDex.PayrollFormat = WelroDex.modEnums.enmPayrollFormat.XML_DEPARTMENTS, LocOpts.ShowSurnameLast, SelectedSite.FullSiteName, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS),
                                                                                         True, True, True, True, False, _comodFiles.GlobalSettings.HrsAndCodesOnTSSummary, False, _comodFiles.GlobalSettings.PayGroupOnTSSummary)
 
         End If

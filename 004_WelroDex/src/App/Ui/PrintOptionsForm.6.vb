@@ -80,7 +80,7 @@ Partial Friend Class PrintOptionsForm
 		lstSort.Items.Clear()
 
 		'delete existing in listview
-		Call lswEmployeeList.Items.Clear()
+		Call WeeksList.Items.Clear()
 
 		AL = Nothing
 
@@ -101,17 +101,17 @@ Partial Friend Class PrintOptionsForm
 				dtWeek = CDate(Me.lstSort.Items.Item(btJ))
 				' The end date is 13 days after the start for fortnightly timesheets and 6 for
 				' weekly ones. Tag keeps the start date, which export reads back.
-				Me.lswEmployeeList.Items.Add(Format(dtWeek, StringTable.StringTable.GetMessageText(218742)) & StringTable.StringTable.GetMessageText(63582) & Format(dtWeek.AddDays(CDbl(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6))), StringTable.StringTable.GetMessageText(218742))).Tag = dtWeek
+				Me.WeeksList.Items.Add(Format(dtWeek, StringTable.StringTable.GetMessageText(218742)) & StringTable.StringTable.GetMessageText(63582) & Format(dtWeek.AddDays(CDbl(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6))), StringTable.StringTable.GetMessageText(218742))).Tag = dtWeek
 			Catch VbErr As Exception
 				'skip entries that are not dates
 			End Try
 		Next
 
 		'select first
-		If (Me.lswEmployeeList.Items.Count() > 0) Then
+		If (Me.WeeksList.Items.Count() > 0) Then
 			' A week is selected at the start, so preview, print and export can run without a
 			' click.
-			Me.lswEmployeeList.Items.Item(0).Selected = True
+			Me.WeeksList.Items.Item(0).Selected = True
 		End If
 	End Sub
 
@@ -129,7 +129,7 @@ Partial Friend Class PrintOptionsForm
 			Exit Sub
 		End If
 
-		If (Me.lswEmployeeList.SelectedItems.Count = 0) Then
+		If (Me.WeeksList.SelectedItems.Count = 0) Then
 			If (_comodFiles.GarviDex.FortnightlyTimesheet = True) Then
 				Call MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(226498), MsgBoxStyle.OkOnly, Nothing)
 			Else
@@ -140,7 +140,7 @@ Partial Friend Class PrintOptionsForm
 
 		Call BuildPrintData(False)
 
-		If (Me._printData.MaxColumnsInSection > 15) Then
+		If (Me._printData.MaxColumnsInASection() > 15) Then
 			'ask whether to print two pages wide
 			If (MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(226572), MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes) Then
 				' _isDisposing holds the two-pages-wide choice for OnPrintPage. It is asked only
@@ -169,10 +169,10 @@ Partial Friend Class PrintOptionsForm
 	Private Sub OnPrintClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
 	Dim cmdPrintDialog1 As PrintDialog
 
-		If (Me.lswEmployeeList.SelectedItems.Count <> 0) Then
+		If (Me.WeeksList.SelectedItems.Count <> 0) Then
 			Call BuildPrintData(False)
 
-			If (Me._printData.MaxColumnsInSection > 15) Then
+			If (Me._printData.MaxColumnsInASection() > 15) Then
 				'ask whether to print two pages wide
 				If (MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(226572), MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes) Then
 					Me._isDisposing = True
@@ -181,7 +181,7 @@ Partial Friend Class PrintOptionsForm
 				End If
 			End If
 
-			cmdPrintDialog1 = Me.PrintDialog1
+			cmdPrintDialog1 = Me.PrintDialog
 			cmdPrintDialog1.Document = Me.PrintDocument
 
 			If (cmdPrintDialog1.ShowDialog(Me) = DialogResult.OK) Then
@@ -244,7 +244,7 @@ Partial Friend Class PrintOptionsForm
 	Dim stTitle As String
 	Dim stEnd As String
 
-		If (Me.lswEmployeeList.SelectedItems.Count = 0) Then
+		If (Me.WeeksList.SelectedItems.Count = 0) Then
 			If (_comodFiles.GarviDex.FortnightlyTimesheet = True) Then
 				Call MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(226750), MsgBoxStyle.OkOnly, Nothing)
 			Else
@@ -266,7 +266,7 @@ Partial Friend Class PrintOptionsForm
 
 		Call BuildPrintData(True)
 
-		dtSt = CDate(Me.lswEmployeeList.SelectedItems(0).Tag)
+		dtSt = CDate(Me.WeeksList.SelectedItems(0).Tag)
 		stEnd = Format(dtSt.AddDays(CDbl(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6))), StringTable.StringTable.GetMessageText(226916))
 
 		stTitle = StringTable.StringTable.GetMessageText(225988)

@@ -8,6 +8,11 @@ Partial Class PrintOptionsForm
     Private Class DepartmentHours
         Public Title As String
         Public Minutes As Single()
+
+        Public Sub New(ByVal title As String, ByVal minutes As Single())
+            Me.Title = title
+            Me.Minutes = minutes
+        End Sub
     End Class
 
     Public Class StaffRowBuilder
@@ -39,6 +44,23 @@ Partial Class PrintOptionsForm
         Public SortKey As String
         Public Periods As DayBlock()
         Public Staff As clStaff
+
+        ''' <summary>
+        ''' A fortnight of day blocks, each with its three line lists ready to take lines; the
+        ''' entry sorts by its name.
+        ''' </summary>
+        Public Sub New(ByVal entryName As String, ByVal staffMember As clStaff)
+            Name = entryName
+            SortKey = entryName
+            Staff = staffMember
+            ReDim Periods(13)
+            For dayIndex As Integer = 0 To 13
+                Periods(dayIndex) = New DayBlock
+                Periods(dayIndex).Rows = New List(Of PeriodLine)
+                Periods(dayIndex).ExtraRows = New List(Of PeriodLine)
+                Periods(dayIndex).TotalRows = New List(Of PeriodLine)
+            Next
+        End Sub
     End Class
 
     ''' <summary>

@@ -29,7 +29,7 @@ Partial Friend Class PrintOptionsForm
     ''' WithEvents lets Handles clauses in other partial files hook these fields. Renaming a field
     ''' breaks those clauses, and assigning a new object moves the handlers to it.
     ''' </summary>
-    Friend WithEvents previewPrint As GoodPrintPreviewDialog
+    Friend WithEvents PreviewDialog As GoodPrintPreviewDialog
     Friend WithEvents docPrint As System.Drawing.Printing.PrintDocument
     Friend WithEvents lstSort As System.Windows.Forms.ListBox
     Friend WithEvents pnlNavigate As System.Windows.Forms.Panel

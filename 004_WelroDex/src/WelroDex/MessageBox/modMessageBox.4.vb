@@ -57,7 +57,7 @@ Namespace WelroDex.MessageBox
 
                 Private Sub CenterTitleBar(ByVal sender As Object, ByVal e As EventArgs)
                     ' Copies the window caption so the title bar shows the same text.
-                    _titleBar.CaptionText = Me.Text
+                    _titleBar.Text = Me.Text
                 End Sub
 
                 Private Sub HandleFormClosingTimer(ByVal sender As Object, ByVal e As FormClosingEventArgs)

@@ -10,9 +10,9 @@ Namespace WelroDex.TimesheetUtilsv2_0
             ' With WHOLE_SHIFT_GETS_CLOSEST, splits are never cut at clock times. The role and
             ' department change applies to the whole split.
             Dim oneAction As Boolean = (sUserSettings.Time.DefaultPays.RoleDeptAction = RoleDeptClockOnAction.WHOLE_SHIFT_GETS_CLOSEST)
-            ' With RoleDeptClockOnAction.Nothing, splits may still be cut, but their role and
+            ' With RoleDeptClockOnAction.NONE, splits may still be cut, but their role and
             ' department are never replaced.
-            Dim takeRDActs As Boolean = (sUserSettings.Time.DefaultPays.RoleDeptAction <> RoleDeptClockOnAction.Nothing)
+            Dim takeRDActs As Boolean = (sUserSettings.Time.DefaultPays.RoleDeptAction <> RoleDeptClockOnAction.NONE)
             Dim useOptAllow As Boolean = SiteGarviDex.Custom.UseOptAllows
             Dim OptExistsList As New List(Of String)
             Dim optAllows As APIDictionaryList(Of Long, OptAllowance) = Nothing

@@ -90,7 +90,7 @@ Partial Public Module modAPITimesheetFillv2_0
             ' Opt-in pays run only when the site uses opt allows, or when a role or department
             ' prompt is on and RoleDeptAction is not NoChange. They run before the per-employee
             ' fill, which reads the same iRoster.
-            If SiteGarviDex.Custom.UseOptAllows OrElse ((UserSettings.PromptDeptAtClockon OrElse UserSettings.PromptRoleAtClockon) AndAlso UserSettings.Time.DefaultPays.RoleDeptAction <> enmAutoPayRoleDeptAction.NoChange) Then
+            If SiteGarviDex.Custom.UseOptAllows OrElse ((UserSettings.PromptDeptAtClockon OrElse UserSettings.PromptRoleAtClockon) AndAlso UserSettings.Time.DefaultPays.RoleDeptAction <> RoleDeptClockOnAction.NONE) Then
                 AddPayOptIns(ForDate, iRoster, InsertTimes, InsertTimesWeek2, SiteGarviDex, SiteDepts, UserSettings, payUse, SiteCode, stfUse)
             End If
         End If
@@ -184,7 +184,7 @@ Partial Public Module modAPITimesheetFillv2_0
                 End If
             End If
 
-            If SiteGarviDex.Custom.UseOptAllows OrElse ((UserSettings.PromptDeptAtClockon OrElse UserSettings.PromptRoleAtClockon) AndAlso UserSettings.Time.DefaultPays.RoleDeptAction <> enmAutoPayRoleDeptAction.NoChange) Then
+            If SiteGarviDex.Custom.UseOptAllows OrElse ((UserSettings.PromptDeptAtClockon OrElse UserSettings.PromptRoleAtClockon) AndAlso UserSettings.Time.DefaultPays.RoleDeptAction <> RoleDeptClockOnAction.NONE) Then
                 ' FillShiftSplits takes the place of AddPayOptIns from UpdateDay.
                 FillShiftSplits(ForDate, iRoster, InsertTimes, SiteGarviDex, SiteDepts, UserSettings, payUse, SiteCode, stfUse)
             End If
@@ -321,7 +321,7 @@ Partial Public Module modAPITimesheetFillv2_0
         ' the roster fill only when opt allows or a role or department prompt is on. If
         ' DefaultMethod matches none of the branches, the shift keeps only what survived the
         ' clear.
-        If sSiteSettings.TCP.DefaultPays.DefaultMethod = enmDefaultMethod.GENERATE_OPT_IN_ROSTER OrElse ForceToUseRosterTimes = True Then
+        If sSiteSettings.TCP.DefaultPays.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER OrElse ForceToUseRosterTimes = True Then
             If UseOptAllows OrElse sSiteSettings.PromptForRoleAtClockon OrElse sSiteSettings.PromptForDeptAtClockon Then
                 Call FillShiftFromLegacyRoster(Shift, payUse, stfUse, StartDate, DayIndex, RosterShift, Departments, False, SiteGarviDex, sSiteSettings, InsertTimes, InsertTimesWeek2)
             Else
@@ -386,7 +386,7 @@ Partial Public Module modAPITimesheetFillv2_0
         Dim rIndex As Integer = RosterCalculations2.IndexOfShiftByStaff(InsertRoster.Days(ForDate), Shift.StaffCode)
         If rIndex <> -1 Then RosterShift = InsertRoster.Days(ForDate).Shifts(rIndex)
 
-        If UserSettings.Time.DefaultPays.Method = DefaultPayByMethod.GENERATE_OPT_IN_ROSTER OrElse ForceToUseRosterTimes = True Then
+        If UserSettings.Time.DefaultPays.Method = DefaultPayByMethod.ROSTER OrElse ForceToUseRosterTimes = True Then
             If UseOptAllows OrElse UserSettings.PromptRoleAtClockon OrElse UserSettings.PromptDeptAtClockon Then
                 Call FillShiftFromRoster(ForDate, Shift, payUse, stfUse, StartDate, RosterShift, Departments, False, SiteGarviDex, UserSettings, InsertTimes, InsertTimesWeek2)
             Else

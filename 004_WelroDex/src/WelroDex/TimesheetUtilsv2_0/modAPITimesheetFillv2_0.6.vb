@@ -383,7 +383,7 @@ Partial Public Module modAPITimesheetFillv2_0
                         ' Zero-length splits are still added; only a start after the end is
                         ' skipped.
                         If NewSplit.StartTime <= NewSplit.EndTime Then
-                            AddNewSplit(Shift, NewSplit.Department, Role, iDayPay, NewSplit.StartTime, NewSplit.EndTime, Allowance, UserSettings1, OptAllows, NewSplit.Opt)
+                            FillHoursFromRoster(Shift, NewSplit.Department, Role, iDayPay, NewSplit.StartTime, NewSplit.EndTime, Allowance, UserSettings1, OptAllows, NewSplit.Opt)
                         End If
                     End If
                 End If
@@ -531,7 +531,7 @@ Partial Public Module modAPITimesheetFillv2_0
                             End If
                         End If
                         If NewSplit.StartTime <= NewSplit.EndTime Then
-                            AddNewSplit(Shift, NewSplit.Department, Role, iDayPay, NewSplit.StartTime, NewSplit.EndTime, Allowance, UserSettings, OptAllows, NewSplit.Opt)
+                            FillHoursFromRoster(Shift, NewSplit.Department, Role, iDayPay, NewSplit.StartTime, NewSplit.EndTime, Allowance, UserSettings, OptAllows, NewSplit.Opt)
                         End If
                     End If
                 End If
@@ -661,7 +661,7 @@ Partial Public Module modAPITimesheetFillv2_0
                         ' Zero-length splits are still added; only a start after the end is
                         ' skipped.
                         If NewSplit.StartTime <= NewSplit.EndTime Then
-                            AddNewSplit(Shift, NewSplit.Department, Role, iDayPay, NewSplit.StartTime, NewSplit.EndTime, Allowance, UserSettings, OptAllows, NewSplit.Opt)
+                            FillHoursFromRoster(Shift, NewSplit.Department, Role, iDayPay, NewSplit.StartTime, NewSplit.EndTime, Allowance, UserSettings, OptAllows, NewSplit.Opt)
                         End If
                     End If
                 End If

@@ -334,7 +334,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                 If staffAppSettings.PromptForRoleAtClockon AndAlso staffAppSettings.Allowances.IndexOf(clockedIntoRole) <> -1 Then stPayGroup = clockedIntoRole
             End If
 
-            AddLegacySplitItem(tsShift, pay, role, aG, splitStartDate, splitEndDate, stPayGroup, staffAppSettings, optAllows, optionalAllowanceInput)
+            FillHoursFromRoster(tsShift, pay, role, aG, splitStartDate, splitEndDate, stPayGroup, staffAppSettings, optAllows, optionalAllowanceInput)
         End Sub
 
         Private Sub AddSplit(ByVal dt As Date, ByRef tsShift As Timesheet.Shift, ByVal pG As PayGroup, ByVal i As Integer, ByVal defaultDept As String,
@@ -366,8 +366,8 @@ Namespace WelroDex.TimesheetUtilsv2_0
                 End If
             End If
 
-            Dim splitStartDate As Date = AdjustUserTimeToIncrement(clockIn, True, False, staffSettings)
-            Dim splitEndDate As Date = AdjustUserTimeToIncrement(clockOut, False, False, staffSettings)
+            Dim splitStartDate As Date = AutoAdjustClockTime(clockIn, True, False, staffSettings)
+            Dim splitEndDate As Date = AutoAdjustClockTime(clockOut, False, False, staffSettings)
 
             'Auto adjust if clockon at end of break within tolerance
             If nextClockIn.HasValue Then
@@ -376,7 +376,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                 ' tolerance is off.
                 If (nextClockIn.Value - clockOut).TotalMinutes <= ls.SplitBrkDifferential Then
                     If staffSettings.Time.DefaultPays.BreakToler.Set Then
-                        splitEndDate = AdjustUserTimeToIncrement(clockOut, False, True, staffSettings)
+                        splitEndDate = AutoAdjustClockTime(clockOut, False, True, staffSettings)
                     Else
                         splitEndDate = clockOut
                     End If
@@ -386,7 +386,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             If prevClockOut.HasValue Then
                 'Auto adjust if clockoff at beginning of break within tolerance
                 Dim prevClockOut2 As Date
-                prevClockOut2 = AdjustUserTimeToIncrement(prevClockOut.Value, False, True, staffSettings)
+                prevClockOut2 = AutoAdjustClockTime(prevClockOut.Value, False, True, staffSettings)
                 ' CInt rounds the gap to whole minutes, using banker's rounding at .5.
                 Dim difInMins = CInt((clockIn - prevClockOut.Value).TotalMinutes)
                 If difInMins <= ls.SplitBrkDifferential Then
@@ -413,7 +413,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                 If staffSettings.PromptRoleAtClockon AndAlso staffSettings.Allowances.ContainsKey(clockedIntoRole) Then stPayGroup = clockedIntoRole
             End If
 
-            AddSplitItem(tsShift, pay, role, aG, splitStartDate, splitEndDate, stPayGroup, staffSettings, optAllows, optionalAllowanceInput)
+            FillHoursFromRoster(tsShift, pay, role, aG, splitStartDate, splitEndDate, stPayGroup, staffSettings, optAllows, optionalAllowanceInput)
         End Sub
 
         ''' <summary>
@@ -469,7 +469,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             If isClockOn Then
                 AdjustClockOnTime(dt, adjusted, staffAppSettings.AutoAdjustMinutes, staffAppSettings)
             Else
-                AdjustClockOffTime(dt, adjusted, staffAppSettings.AutoAdjustMinutes, useBreakTolerance, staffAppSettings)
+                AutoAdjustPreviousNextSplit(dt, adjusted, staffAppSettings.AutoAdjustMinutes, useBreakTolerance, staffAppSettings)
             End If
 
             Return adjusted

@@ -20,6 +20,8 @@ Namespace WelroDex.Cloud.Session
             ' (frmJobsByRoleOld, frmMultiSiteTimeSheets.5): suppress nothing.
             None = OK
             Submitted = OK
+            ' App.RosterHelpers.LoadRosterDatesIntoList passes this name for the same call.
+            [Default] = OK
         End Enum
 
         Public Username As String
