@@ -137,6 +137,7 @@ Friend Class ButtonListPanel
                             ScrollToSelectedItem()
                             Dim ChangedHandler As ItemsChangedHandler = _ItemsChanged
                             If ChangedHandler IsNot Nothing Then ChangedHandler.Invoke()
+                            RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
                         End If
                     Else
                         ' Without RaiseEvents the selection is set silently and the display is not
@@ -206,6 +207,7 @@ Friend Class ButtonListPanel
         DrawButtons()
         Dim ChangedHandler As ItemsChangedHandler = _ItemsChanged
         If ChangedHandler IsNot Nothing Then ChangedHandler.Invoke()
+        RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
     End Sub
 
     'Moves the display so that the selected item is visible
@@ -528,6 +530,7 @@ Friend Class ButtonListPanel
         DrawButtons()
         Dim ChangedHandler As ItemsChangedHandler = _ItemsChanged
         If ChangedHandler IsNot Nothing Then ChangedHandler.Invoke()
+        RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
     End Sub
 
     'Code that moves the location

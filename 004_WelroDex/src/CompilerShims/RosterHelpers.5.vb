@@ -172,11 +172,11 @@ Partial Module RosterHelpers
         ' SEE_ADMIN_FINANCIALS.
         CanViewStaffItem = True
 
-        If Not _comodFiles.Access.CheckUserPerms(enumUserPerm.SEE_ADMIN_FINANCIALS) AndAlso Staff.HideFromNonAdminUsers Then
+        If Not _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) AndAlso Staff.HideFromNonAdminUsers Then
             CanViewStaffItem = False
         End If
 
-        If Not _comodFiles.Access.CheckUserPerms(enumUserPerm.SEE_FINANCIALS) Then
+        If Not _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
             CanViewStaffItem = False
         End If
 
@@ -186,12 +186,12 @@ Partial Module RosterHelpers
 
         FindPayGroupForDate = New ObsaTo.Core.PayGroup
 
-        Dim CurrentDate = FullRoster.WeekCommencingDate
+        Dim CurrentDate = FullRoster.StartDate
 
         ' Standard rosters take the pay group in force on the week-commencing date, and other
         ' roster types take the current group.
-        If FullRoster.RosterType = ObsaTo.Core.RosterType.Standard Then
-            FindPayGroupForDate = RP.Item(CurrentDate)
+        If FullRoster.Type = ObsaTo.Core.RosterType.ROSTER Then
+            FindPayGroupForDate = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.ActiveAt(RP, CurrentDate)
         Else
             FindPayGroupForDate = RP.Current
         End If

@@ -8,7 +8,7 @@ Partial Class PrintOptionsForm
         Return DirectCast(target, PrintOptionsForm).PrintDocument1
     End Function
 
-    Private Function GetDocument() As PrintDocument
+    Friend Function GetDocument() As PrintDocument
         Return PrintDocument1
     End Function
 

@@ -29,14 +29,14 @@ Partial Class EndOfDayTimesheetForm
 		Me.pnlNoDoubleClick.SuspendLayout()
 		Me.pnlStaffAccruals.SuspendLayout()
 		Me.grpStaffAccruals.SuspendLayout()
-		Me._pnlTimes.SuspendLayout()
+		Me.pnlTimes.SuspendLayout()
 		Me.grpShow.SuspendLayout()
 		Me.pnlHeadings.SuspendLayout()
 		Me.grpNotes.SuspendLayout()
 		Me.pnlNavigate.SuspendLayout()
 		Me.pnlBottom.SuspendLayout()
 		Me.pnlhidelabels.SuspendLayout()
-		CType(Me._PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+		CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
 		CType(Me.pbnotepad, System.ComponentModel.ISupportInitialize).BeginInit()
 		Me.SuspendLayout()
 		'
@@ -48,10 +48,10 @@ Partial Class EndOfDayTimesheetForm
 		'
 		'_pnlTimes
 		'
-		Me._pnlTimes.Dock = System.Windows.Forms.DockStyle.None
-		Me._pnlTimes.Location = New System.Drawing.Point(100, 100)
-		Me._pnlTimes.Size = New System.Drawing.Size(10, 10)
-		Me._pnlTimes.Visible = False
+		Me.pnlTimes.Dock = System.Windows.Forms.DockStyle.None
+		Me.pnlTimes.Location = New System.Drawing.Point(100, 100)
+		Me.pnlTimes.Size = New System.Drawing.Size(10, 10)
+		Me.pnlTimes.Visible = False
 		'
 		'vscMain
 		'
@@ -164,14 +164,14 @@ Partial Class EndOfDayTimesheetForm
 		Me.Controls.SetChildIndex(Me.lblInstruct, 0)
 		Me.Controls.SetChildIndex(Me.pnlBottom, 0)
 		Me.Controls.SetChildIndex(Me.pnlHeadings, 0)
-		Me.Controls.SetChildIndex(Me._pnlTimes, 0)
+		Me.Controls.SetChildIndex(Me.pnlTimes, 0)
 		Me.Controls.SetChildIndex(Me.pnlNoDoubleClick, 0)
 		Me.Controls.SetChildIndex(Me.pnlNewLook, 0)
 		Me.pnlNoDoubleClick.ResumeLayout(False)
 		Me.pnlStaffAccruals.ResumeLayout(False)
 		Me.pnlStaffAccruals.PerformLayout()
 		Me.grpStaffAccruals.ResumeLayout(False)
-		Me._pnlTimes.ResumeLayout(False)
+		Me.pnlTimes.ResumeLayout(False)
 		Me.grpShow.ResumeLayout(False)
 		Me.grpShow.PerformLayout()
 		Me.pnlHeadings.ResumeLayout(False)
@@ -183,7 +183,7 @@ Partial Class EndOfDayTimesheetForm
 		Me.pnlBottom.ResumeLayout(False)
 		Me.pnlhidelabels.ResumeLayout(False)
 		Me.pnlhidelabels.PerformLayout()
-		CType(Me._PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+		CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
 		CType(Me.pbnotepad, System.ComponentModel.ISupportInitialize).EndInit()
 		Me.ResumeLayout(False)
 

@@ -59,7 +59,7 @@ Partial Class uctPaysNewLook
       Dim iLastDay As Integer
       Dim iDay As Integer
 
-      RosterHelpers.FillRosterSortCombo(cboSort, New NewCombo, New clSubmitted)
+      RosterHelpers.PopulateColumnCombos(cboSort, New NewCombo, New clSubmitted)
 
       ' Fortnightly rosters list 14 days (offsets 0 to 13), all others 7 (0 to 6).
       If _comodFiles.GarviDex.FortnightlyRoster Then
@@ -95,7 +95,7 @@ Partial Class uctPaysNewLook
 
       ' Without SEE_FINANCIALS the cost checkbox is hidden and costs are marked as not showing.
       ' With it, the box is ticked only when HideCosts is off, and is otherwise left as it was.
-      If _comodFiles.Access.IsActionAllowed(enumUserPerm.SEE_FINANCIALS) Then
+      If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
          If Not _comodFiles.LocOpts.Roster.HideCosts Then
             nlchkCostPerShift.Checked = True
          End If

@@ -136,9 +136,9 @@ Namespace PayrollPrinting
             ' The styled list is nlchkSelDepartments, not a name derived from chkDepartmentsList.
             ' Both fields must be kept when renaming.
             oldControl = chkDepartmentsList
-            newControl = nlchkSelDepartments
+            newControl = nlchkDepartmentsList
             ControlHelpers.ReplaceControl(oldControl, newControl)
-            nlchkSelDepartments = DirectCast(newControl, NewCheckedListBox)
+            nlchkDepartmentsList = DirectCast(newControl, NewCheckedListBox)
             chkDepartmentsList = DirectCast(oldControl, CheckedListBox)
 
             oldControl = chkOnlyInclude

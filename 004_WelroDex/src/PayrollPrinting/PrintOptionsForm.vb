@@ -650,6 +650,14 @@ Partial Friend Class PrintOptionsForm
         Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
     End Function
 
+    Friend Shared Sub SetTitleBarButtonHoverColor(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, WelroDex.NewTitleBar).ButtonHoverBackground = value
+    End Sub
+
+    Friend Shared Sub SetTitleBarControlBoxColor(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, WelroDex.NewTitleBar).ControlBoxImageColor = value
+    End Sub
+
     Friend Shared Sub SetTitleBarHighlightColor(ByVal target As Object, ByVal value As Color)
         Global.App.RosterSelection.DayGroupForm.SetTitleBarHighlightColor(target, value)
     End Sub

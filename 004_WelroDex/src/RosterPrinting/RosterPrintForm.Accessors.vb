@@ -4,6 +4,14 @@ Namespace RosterPrinting
 Partial Friend Class RosterPrintForm
     Inherits Form
 
+    ''' <summary>
+    ''' For forms built on this one: creates this form's own controls and leaves the derived form
+    ''' to add its layout and call InitializeForm.
+    ''' </summary>
+    Protected Sub New()
+        InitializeComponent()
+    End Sub
+
     Friend Function GetPrintDocument() As PrintDocument
         Return PrintDocument1
     End Function

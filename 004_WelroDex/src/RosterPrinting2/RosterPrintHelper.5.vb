@@ -65,7 +65,7 @@ Partial Module RosterPrintHelper
                     ' totals row. They are indexed the same way as g.Columns.
                     Dim dayHdts(g.Columns.Count - 1) As Single, totHdts(g.Columns.Count - 1) As Single
 
-                    Dim cwcp As CustomisedAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(s, CustomisedAwardBatches.Items("").CustomisedAward)
+                    Dim cwcp As CustomisedAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(s, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
                     For iRow As Int32 = 0 To s.Rows.Count - 1
 
                         ' iss is only used for the hidden-from-non-admins check in the
@@ -94,12 +94,12 @@ Partial Module RosterPrintHelper
                                 ' Admins add every row to the column totals. SEE_FINANCIALS users
                                 ' add only staff not hidden from non-admins. Anyone else adds
                                 ' nothing.
-                                If (Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
+                                If (_comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
                                     'ShowFinancials
                                     totWage += rowHwages(i)
                                     dayHdts(i) += rowHjrs(i)
                                     totHdts(i) += rowHwages(i)
-                                ElseIf (Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso (Not StaffRosterHelpers.IsHiddenFromNonAdmins(ClonedStaff(iss)))) Then
+                                ElseIf (_comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso (Not StaffRosterHelpers.IsHiddenFromNonAdmins(ClonedStaff(iss)))) Then
 
                                     totWage += rowHwages(i)
                                     dayHdts(i) += rowHjrs(i)
@@ -126,7 +126,7 @@ Partial Module RosterPrintHelper
                                     ' tSpreadCols counts rows actually added, so shading
                                     ' alternates over visible rows, starting with the first row
                                     ' shaded.
-                                    If tSpreadCols Mod 2 = 0 Then lItem.BackColor = System.Drawing.Color.FromArgb(Colours.Standard.AlternateRowBackColour)
+                                    If tSpreadCols Mod 2 = 0 Then lItem.BackColor = System.Drawing.Color.FromArgb(_comodFiles.Colours.Standard.AlternateRowBackColour)
                                     ' Without this, the per-cell BackColor and ForeColor set below
                                     ' would be ignored in favour of the item's style.
                                     lItem.UseItemStyleForSubItems = False
@@ -135,7 +135,7 @@ Partial Module RosterPrintHelper
 
                                     m = lItem.SubItems.Add(s.Rows(iRow).PayGroup)
 
-                                    If tSpreadCols Mod 2 = 0 Then m.BackColor = System.Drawing.Color.FromArgb(Colours.Standard.AlternateRowBackColour)
+                                    If tSpreadCols Mod 2 = 0 Then m.BackColor = System.Drawing.Color.FromArgb(_comodFiles.Colours.Standard.AlternateRowBackColour)
 
                                     For i2 = 0 To g.Columns.Count - 1
 
@@ -143,23 +143,23 @@ Partial Module RosterPrintHelper
                                         If rowHjrs(i2) = 0 Then
                                             m = lItem.SubItems.Add("")
                                         Else
-                                            If Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+                                            If _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
                                                 m = lItem.SubItems.Add(Format(rowHjrs(i2) / 60, StringTable.StringTable.GetMessageText(17134)) & StringTable.StringTable.GetMessageText(44902) & Format(rowHwages(i2), StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844))
-                                            ElseIf Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso (Not StaffRosterHelpers.IsHiddenFromNonAdmins(ClonedStaff(iss))) Then
+                                            ElseIf _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso (Not StaffRosterHelpers.IsHiddenFromNonAdmins(ClonedStaff(iss))) Then
                                                 m = lItem.SubItems.Add(Format(rowHjrs(i2) / 60, StringTable.StringTable.GetMessageText(17134)) & StringTable.StringTable.GetMessageText(44902) & Format(rowHwages(i2), StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844))
                                             Else
                                                 m = lItem.SubItems.Add(Format(rowHjrs(i2) / 60, StringTable.StringTable.GetMessageText(17134)))
                                             End If
 
                                         End If
-                                        If tSpreadCols Mod 2 = 0 Then m.BackColor = System.Drawing.Color.FromArgb(Colours.Standard.AlternateRowBackColour)
+                                        If tSpreadCols Mod 2 = 0 Then m.BackColor = System.Drawing.Color.FromArgb(_comodFiles.Colours.Standard.AlternateRowBackColour)
 
                                     Next
 
 
-                                    If Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+                                    If _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
                                         m = lItem.SubItems.Add(Format(dayTot / 60, StringTable.StringTable.GetMessageText(17134)) & StringTable.StringTable.GetMessageText(44902) & Format(totWage, StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844))
-                                    ElseIf Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso (Not StaffRosterHelpers.IsHiddenFromNonAdmins(ClonedStaff(iss))) Then
+                                    ElseIf _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso (Not StaffRosterHelpers.IsHiddenFromNonAdmins(ClonedStaff(iss))) Then
                                         m = lItem.SubItems.Add(Format(dayTot / 60, StringTable.StringTable.GetMessageText(17134)) & StringTable.StringTable.GetMessageText(44902) & Format(totWage, StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844))
                                     Else
                                         m = lItem.SubItems.Add(Format(dayTot / 60, StringTable.StringTable.GetMessageText(17134)))
@@ -191,7 +191,7 @@ Partial Module RosterPrintHelper
                         If dayHdts(i) = 0 Then
                             lvi.SubItems.Add("")
                         Else
-                            lvi.SubItems.Add(Format(dayHdts(i) / 60, StringTable.StringTable.GetMessageText(17134)) & If(Access.Allowed(enumUserPerm.SEE_FINANCIALS), StringTable.StringTable.GetMessageText(44902) & Format(totHdts(i), StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844), ""))
+                            lvi.SubItems.Add(Format(dayHdts(i) / 60, StringTable.StringTable.GetMessageText(17134)) & If(_comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), StringTable.StringTable.GetMessageText(44902) & Format(totHdts(i), StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844), ""))
                         End If
                     Next
 
@@ -200,7 +200,7 @@ Partial Module RosterPrintHelper
                     If CostTotal = 0 Then
                         lvi.SubItems.Add("")
                     Else
-                        lvi.SubItems.Add(Format(CostTotal / 60, StringTable.StringTable.GetMessageText(17134)) & If(Access.Allowed(enumUserPerm.SEE_FINANCIALS), StringTable.StringTable.GetMessageText(44902) & Format(HoursTotal, StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844), ""))
+                        lvi.SubItems.Add(Format(CostTotal / 60, StringTable.StringTable.GetMessageText(17134)) & If(_comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), StringTable.StringTable.GetMessageText(44902) & Format(HoursTotal, StringTable.StringTable.GetMessageText(245938)) & StringTable.StringTable.GetMessageText(16844), ""))
                     End If
 
                     'remove any columns from view that have no entries
@@ -306,9 +306,9 @@ Partial Module RosterPrintHelper
 
 
         ' PrtBfr is replaced here, not appended to, so its previous contents are dropped.
-        PrtBfr = ConvertMgmtData(RosterStartDate, thisDayGrp, SubmittedRoster, RosterFileNames, Bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, False, False, Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff)
+        PrtBfr = ConvertMgmtData(RosterStartDate, thisDayGrp, SubmittedRoster, RosterFileNames, Bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, False, False, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff)
         'if we have a fortnightly roster, we need the data of the second week as well
-        If GarviDex.FortnightlyRoster Then PrtBfr.Append(ConvertMgmtData(RosterStartDate.AddDays(7), thisDayGrp, SubmittedRoster, RosterFileNames, Bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, True, False, Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff))
+        If GarviDex.FortnightlyRoster Then PrtBfr.Append(ConvertMgmtData(RosterStartDate.AddDays(7), thisDayGrp, SubmittedRoster, RosterFileNames, Bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, True, False, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff))
 
         Return True
 
@@ -332,8 +332,8 @@ Partial Module RosterPrintHelper
 
         If show Then
 
-            PageBuffer = ConvertMgmtData(RosterStartDate, thisDayGrp, SubmittedRoster, RosterFileNames, bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, False, False, Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff)
-            If GarviDex.FortnightlyRoster Then PageBuffer.Append(ConvertMgmtData(RosterStartDate.AddDays(7), thisDayGrp, SubmittedRoster, RosterFileNames, bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, True, False, Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff))
+            PageBuffer = ConvertMgmtData(RosterStartDate, thisDayGrp, SubmittedRoster, RosterFileNames, bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, False, False, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff)
+            If GarviDex.FortnightlyRoster Then PageBuffer.Append(ConvertMgmtData(RosterStartDate.AddDays(7), thisDayGrp, SubmittedRoster, RosterFileNames, bounded, LocOpts.ShowSurnameLast, CurrentRosterType = enumRosterType.ROTATING_ROSTER, PageNumber, CurrentRosterType = enumRosterType.TEMPLATE, ExportFileName, GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, True, False, _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), ClonedStaff))
 
         ElseIf bounded Then
 

@@ -301,7 +301,7 @@ Partial Module RosterPrintHelper
         If staffIndex = -1 Then
             Out = "Staff Code:" & ChrW(160) & StaffCode
         Else
-            Out = Source(staffIndex).FullName()
+            Out = Source(staffIndex).FullName(Not _comodFiles.LocOpts.ShowSurnameLast, True)
         End If
 
         Return Out

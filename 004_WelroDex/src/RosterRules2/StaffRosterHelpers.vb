@@ -142,7 +142,7 @@ Module StaffRosterHelpers
             End If
         Next
 
-        If retData.Count = 0 AndAlso GarviDex.DepartmentOption <> enumLSDeptOption.NotUsed AndAlso GarviDex.Departments.Count > 0 Then
+        If retData.Count = 0 AndAlso GarviDex.DepartmentOption <> modEnums.enmDeptOptions.NO_DEPARTMENTS AndAlso GarviDex.Departments.Count > 0 Then
             retData.Add(GarviDex.Departments(0).Name)
         End If
 
@@ -286,7 +286,7 @@ Module StaffRosterHelpers
                     Return True
                 ElseIf exHideOnClockList = True Then
                     Return False
-                ElseIf Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+                ElseIf _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
                     Return False
                 ElseIf StaffAPI.Items(x).CentralOverrides.HideFromNonAdminUsers Then
                     Return True
@@ -332,7 +332,7 @@ Module StaffRosterHelpers
                     Return StaffAPI.Items(x).SiteInfo(SiteName).ExcludeFromBudget
                 ElseIf StaffAPI.Items(x).SiteInfo(SiteName).ExcludeFromBudget Then
                     Return True
-                ElseIf Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+                ElseIf _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
                     Return False
                 ElseIf StaffAPI.Items(x).HideFromNonAdminUsers Then
                     Return True
@@ -1074,11 +1074,11 @@ Module StaffRosterHelpers
     End Sub
 
     Public Function UsesLocations() As Boolean
-        Return UserSettings.Clock.UseLocations
+        Return _comodFiles.UserSettings.Clock.UseLocations
     End Function
 
     Public Function ShowsLocationAbbreviation() As Boolean
-        Return UserSettings.Clock.ShowLocAbbrev
+        Return _comodFiles.UserSettings.Clock.ShowLocAbbrev
     End Function
 
     ''' <summary>
@@ -1253,7 +1253,7 @@ Module StaffRosterHelpers
 
     Public Function GetLocationAbbreviation(ByVal RAbbrev As String) As String
 
-        Return UserSettings.Clock.LocAbbrevs(RAbbrev)
+        Return _comodFiles.UserSettings.Clock.LocAbbrevs(RAbbrev)
 
     End Function
 
@@ -1276,7 +1276,7 @@ Module StaffRosterHelpers
     End Function
 
     Public Function BlocksInterSiteClocks() As Boolean
-        Return UserSettings.Clock.NoInterSiteClocks
+        Return _comodFiles.UserSettings.Clock.NoInterSiteClocks
     End Function
 
     Public Function HasStartDate(ByVal StaffCode As String) As Boolean

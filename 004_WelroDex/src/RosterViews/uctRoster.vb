@@ -2,15 +2,17 @@ Imports WelroDex
 Imports WelroDex.modEnums
 Imports WelroDex.NewLook.Colours
 
-Namespace RosterViews
-Partial Friend Class uctRoster
+Namespace JSfZsksshbgg9dprepx
+Partial Friend Class uctPaysNewLook
     Inherits uctPays
 
     Private newRoster As Boolean
+#If False Then ' repeats the fields of uctPaysNewLook in JSfZsksshbgg9dprepx/uctPaysNewLook.vb
     Private _rosterSortOption As enmRosterSort
 
     Friend WithEvents pnlMain As Panel
     Friend WithEvents cboSort As NewCombo
+#End If
 
     Private Sub UpdateHoursLabels()
         If chkRosterByStaffMember.Checked = False Then

@@ -105,7 +105,7 @@ Partial Public Class DepRoleLinkOnly
     End Sub
 
     Private Sub OnSaveClicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' Saving runs only when no role is left checked. Otherwise focus moves to Button9 and
+        ' Saving runs only when no role is left checked. Otherwise focus moves to the add-role button and
         ' nothing is saved.
         If RoleListView.CheckedItems.Count = 0 Then
             SaveDepRoleLink()
@@ -114,7 +114,7 @@ Partial Public Class DepRoleLinkOnly
             MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
         Else
             MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
-            Button9.Select()
+            butAddRole.Select()
         End If
     End Sub
 

@@ -87,5 +87,17 @@ Partial Public Class DepRoleLinkOnly
     Friend Shared Function GetOkButton(ByVal target As Object) As Object
         Return DirectCast(target, DepRoleLinkOnly).OkButton
     End Function
+
+    Friend Shared Function GetTreeView(ByVal target As Object) As TreeView
+        Return DirectCast(target, DepRoleLinkOnly).DepartmentTree2
+    End Function
+
+    ''' <summary>
+    ''' The form can only run with the user settings read; without them it closes, as the other
+    ''' settings forms do when the read fails.
+    ''' </summary>
+    Private Sub CheckRunForms(ByVal form As Form)
+        If _currentUserSettings Is Nothing Then form.Close()
+    End Sub
 End Class
 End Namespace

@@ -193,5 +193,7 @@ Public Class NewContextMenu
         End Using
     End Sub
 
+    ' The font of the header selection buttons (see ButtonListPanel), used for the menu items too.
+    Private Const SCREEN_TOP_TEXT_BUTTON_FONT As String = "SF UI Text"
 End Class
 End Namespace

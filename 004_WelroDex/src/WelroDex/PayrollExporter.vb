@@ -53,5 +53,13 @@ Partial Public Class PayrollExporter
     Friend Shared Function RowHasAdjustments(ByVal row As Object) As Boolean
         Return DirectCast(row, clSubmitted.clRow).HasAdjustments
     End Function
+
+    ''' <summary>What an exporter's OutputType reports it produces, shown with the export.</summary>
+    Public NotInheritable Class eOutputType
+        Private Sub New()
+        End Sub
+        ' Files written to a folder.
+        Public Const FileSystem As String = "Files"
+    End Class
 End Class
 End Namespace

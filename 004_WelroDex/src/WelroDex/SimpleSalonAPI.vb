@@ -258,5 +258,10 @@ Partial Public Class SimpleSalonAPI
     Friend Shared Function LookupString(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
+
+    ''' <summary>Runs a command on the portal database, where the site information is kept.</summary>
+    Friend Shared Sub RunDramerexCommand(ByVal sql As String)
+        Global.WelroDex.SportalRestAPI.restModSportal.Run_SportalSqlCmd(sql)
+    End Sub
 End Class
 End Namespace

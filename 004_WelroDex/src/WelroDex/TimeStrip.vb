@@ -381,5 +381,8 @@ Public Class TimeStrip
 
         Return HourWidth
     End Function
+
+    ' The font family of the branded (capture) layout, which the program embeds.
+    Private Const gCloudRosterFontName As String = "Montserrat"
 End Class
 End Namespace

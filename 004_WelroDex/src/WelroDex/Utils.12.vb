@@ -85,6 +85,53 @@ Partial Public Class Utils
         End Try
     End Function
 
+    ''' <summary>
+    ''' The image saved in the format its extension names (".PNG", ".JPG", ".BMP", ".GIF"; any
+    ''' other extension saves PNG), as Base64 text.
+    ''' </summary>
+    Public Shared Function ConvertImageToBase64String(ByVal SourceImage As Image, ByVal Extension As String) As String
+        Dim format As System.Drawing.Imaging.ImageFormat
+        Select Case If(Extension, "").Trim().ToUpperInvariant()
+            Case ".JPG", ".JPEG", "JPG", "JPEG"
+                format = System.Drawing.Imaging.ImageFormat.Jpeg
+            Case ".BMP", "BMP"
+                format = System.Drawing.Imaging.ImageFormat.Bmp
+            Case ".GIF", "GIF"
+                format = System.Drawing.Imaging.ImageFormat.Gif
+            Case Else
+                format = System.Drawing.Imaging.ImageFormat.Png
+        End Select
+        Using buffer As New MemoryStream()
+            SourceImage.Save(buffer, format)
+            Return Convert.ToBase64String(buffer.ToArray())
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Opens the file with the program Windows has for its type, such as a saved Excel export.
+    ''' </summary>
+    Public Sub LaunchDoc(ByVal FileName As String)
+        Process.Start(New ProcessStartInfo(FileName) With {.UseShellExecute = True})
+    End Sub
+
+    ''' <summary>
+    ''' The SHA-256 digest of the text as Base64, e.g. to make a unique scratch file name.
+    ''' </summary>
+    Public Function CreateHash(ByVal Text As String) As String
+        Using hasher As System.Security.Cryptography.SHA256 = System.Security.Cryptography.SHA256.Create()
+            Return Convert.ToBase64String(hasher.ComputeHash(System.Text.Encoding.UTF8.GetBytes(If(Text, ""))))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' The folder for scratch data files, ending in a separator.
+    ''' </summary>
+    Public ReadOnly Property DATATEMPFOLDER As String
+        Get
+            Return Path.GetTempPath()
+        End Get
+    End Property
+
     Public Function GetResizedImage(ByRef oldImage As Bitmap, maxWidth As Integer, maxHeight As Integer, Optional IgnoreCurrSize As Boolean = False) As Bitmap
         If IgnoreCurrSize Or oldImage.Width > maxWidth Or oldImage.Height > maxHeight Then
             ' A zero image height or zero maxHeight throws a DivideByZeroException on the Decimal

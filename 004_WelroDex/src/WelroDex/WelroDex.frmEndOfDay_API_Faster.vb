@@ -28,5 +28,15 @@ Partial Public Class frmEndOfDay_API_Faster
         End If
     End Sub
 
+    ''' <summary>A form already closing or closed is not processed on Shown.</summary>
+    Private Shared Function IsFormUnavailable(ByVal form As Form) As Boolean
+        Return form.IsDisposed OrElse form.Disposing
+    End Function
+
+    ''' <summary>The date the form opens on: the first unsubmitted timesheet date, today when there is none.</summary>
+    Private Shared Function ToShownDate(ByVal firstUnsubmitted As Object) As Date
+        If firstUnsubmitted Is Nothing OrElse IsDBNull(firstUnsubmitted) Then Return Date.Today
+        Return CDate(firstUnsubmitted)
+    End Function
 End Class
 End Namespace

@@ -379,5 +379,26 @@ Partial Public Module _comodSerialise
     Private Function APIStaffWithStaffExt(ByVal siteName As String, ByVal staffList As ObsaTo.Core.StaffList) As clStaffExt
         Return RosterRules2.StaffRosterHelpers.BuildStaffExt(siteName, staffList)
     End Function
+
+    ''' <summary>Whether the program's licence credentials are loaded.</summary>
+    Private Function IsLicensed() As Boolean
+        Return _comodFiles.AppCredentials IsNot Nothing
+    End Function
+
+    ''' <summary>Whether settings saved on this computer can be read in place of the server's.</summary>
+    Private Function IsRadEnabled() As Boolean
+        Return UserSettingsStorage.UserSettingsFile.HasSavedSettings()
+    End Function
+
+    ''' <summary>
+    ''' Shows the notes just written in any open message centre (they are already copied into
+    ''' _comodFiles.Notes by the caller).
+    ''' </summary>
+    Private Sub WriteNotesForm(ByVal owner As Form, ByVal notes As ObsaTo.Core.Notes)
+        For Each openForm As Form In Application.OpenForms
+            Dim centre As frmNewLookMessageCentre = TryCast(openForm, frmNewLookMessageCentre)
+            If centre IsNot Nothing AndAlso Not centre.IsDisposed Then centre.LoadNotesDeptOrStaff()
+        Next
+    End Sub
 End Module
 End Namespace

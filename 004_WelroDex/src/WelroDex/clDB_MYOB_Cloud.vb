@@ -176,7 +176,7 @@ Namespace WelroDex
                 ' start of the 8th when weekly, or the 1st when fortnightly.
                 Dim StartDate As Date = PeriodEndDate.AddDays(If(IsWeekly, -6, -13))
                 Dim sheets As New List(Of MYOB._TimesheetList.Item)
-                If GetTimesheets(frmOwner, PayrollFormat, StartDate, Me.PeriodEndDate, sheets, outError, True) = False Then
+                If MYOB.modMYOBAPI.GetTimesheets(frmOwner, PayrollFormat, StartDate, Me.PeriodEndDate, sheets, outError, True) = False Then
                     outError = "A problem occured while retrieving the existing sets of timesheets for filtering: " & outError
                     Return False
                 End If
@@ -339,7 +339,7 @@ Namespace WelroDex
             Me.IsWeekly = IsWeekly
             CurrentSiteName = SiteName
             ' Login details are set again for every store before its company file is selected.
-            SetLoginDetails(frmOwner, PayrollFormat, GetMyMYOBEmailForPayrollSystem(Mappings), GetMyMYOBPasswordForPayrollSystem(Mappings), Mappings.UseMYOBCloud, Mappings.UseManualXeroAuth, Mappings.EnableTimeout, Mappings.RequestTimeoutSeconds, Mappings.RemoteIPAddress)
+            MYOB.modMYOBAPI.SetLoginDetails(frmOwner, PayrollFormat, GetMyMYOBEmailForPayrollSystem(Mappings), GetMyMYOBPasswordForPayrollSystem(Mappings), Mappings.UseMYOBCloud, Mappings.UseManualXeroAuth, Mappings.EnableTimeout, Mappings.RequestTimeoutSeconds, Mappings.RemoteIPAddress)
             If SelectCompanyFile(frmOwner, PayrollFormat, FileName, UserID, Password, outError, False) = False Then Return False
 
             If GetWagePayrollCategories(frmOwner, PayrollFormat, PayCats, outError, False) = False Then
@@ -554,7 +554,7 @@ Namespace WelroDex
             End If
 
             Dim errStr As String = ""
-            SetLoginDetails(Form, PayrollFormat, GetMyMYOBEmailForPayrollSystem(Mappings), GetMyMYOBPasswordForPayrollSystem(Mappings), Mappings.UseMYOBCloud, Mappings.UseManualXeroAuth, Mappings.EnableTimeout, Mappings.RequestTimeoutSeconds, Mappings.RemoteIPAddress)
+            MYOB.modMYOBAPI.SetLoginDetails(Form, PayrollFormat, GetMyMYOBEmailForPayrollSystem(Mappings), GetMyMYOBPasswordForPayrollSystem(Mappings), Mappings.UseMYOBCloud, Mappings.UseManualXeroAuth, Mappings.EnableTimeout, Mappings.RequestTimeoutSeconds, Mappings.RemoteIPAddress)
             If SelectCompanyFile(Form, PayrollFormat, FileName, UserID, Password, errStr, False) = False Then
                 MessageBox.modMessageBox.Show(Form, errStr)
                 Return False
@@ -629,7 +629,7 @@ Namespace WelroDex
             End If
 
             Dim errStr As String = ""
-            SetLoginDetails(Form, PayrollFormat, MYOBEmail, MYOBPassword, Mappings.UseMYOBCloud, Mappings.UseManualXeroAuth, Mappings.EnableTimeout, Mappings.RequestTimeoutSeconds, Mappings.RemoteIPAddress)
+            MYOB.modMYOBAPI.SetLoginDetails(Form, PayrollFormat, MYOBEmail, MYOBPassword, Mappings.UseMYOBCloud, Mappings.UseManualXeroAuth, Mappings.EnableTimeout, Mappings.RequestTimeoutSeconds, Mappings.RemoteIPAddress)
             If SelectCompanyFile(Form, PayrollFormat, FileName, UserID, Password, errStr, False) = False Then
                 MessageBox.modMessageBox.Show(Form, errStr)
                 Return False

@@ -169,7 +169,7 @@ Public Class clExportPAYPAC
                         End If
                     End If
 
-                    Dim payGroupForStaff As clGroups.clPayGroup = GetPayGroup(stfUse, useSubmit.Rows(iLoop).StaffCode, payUse)
+                    Dim payGroupForStaff As clGroups.clGroup = GetPayGroup(stfUse, useSubmit.Rows(iLoop).StaffCode, payUse)
                     ' Continue For moves to the next department pass, so staff with no pay group
                     ' produce no lines.
                     If payGroupForStaff Is Nothing Then
@@ -456,7 +456,7 @@ Public Class clExportPAYPAC
                         End If
                     End If
 
-                    Dim payGroupForStaff As ObsaTo.Core.PayGroup = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetPayGroup(StaffItem, PayrollPayGroup)
+                    Dim payGroupForStaff As ObsaTo.Core.Group = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetPayGroup(StaffItem, PayrollPayGroup)
                     If payGroupForStaff Is Nothing Then
                         Continue For
                     End If

@@ -19,6 +19,8 @@ Public Class clOptAllowance
     Enum AllowancePromptType
         Yes_Or_No = 0
         Number_Input = 1
+        ' Chosen between two radio buttons; the value ObsaTo's prompt type calls On_Off.
+        Radio_Button = 2
     End Enum
     Enum AllowanceVisibility
         Do_Not_Show_When_Clocking = 0

@@ -15,6 +15,7 @@ Public Class clSales
     Private Const LANGUAGE_DEPARTMENT_NAME2 As String = "Department Name"
     Private Const LANGUAGE_DEPARTMENT_SALES_COGS As String = "COGS"
     Private Const LANGUAGE_DEPARTMENT_SALES_NET_SALES As String = "Net Sales"
+    Private Const LANGUAGE_SALES_TIME_8am As String = "8:00 AM"
     Private Const LANGUAGE_THIS_POS_SYSTEM_DOES_NOT_SUPPORT_SALES_DEPARTS As String = "This POS system does not support sales by department."
     Private Const LANGUAGE_UNABLE_TO_LOAD_SALES_DATE As String = "Unable to load the sales data: "
     Private Const LANGUAGE_UNABLE_TO_OPEN_BLUIZE_DB As String = "Unable to open the POS database: "

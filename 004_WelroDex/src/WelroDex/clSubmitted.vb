@@ -359,5 +359,10 @@ Partial Public Class clSubmitted
     Friend Shared Function GetPeriodOverlapMinutes(ByVal span As clPeriod, ByVal period As clPeriod) As Integer
         Return span.OverlapMinutes(period)
     End Function
+
+    ''' <summary>Empties the list of reallocated site codes (a list not yet made needs no emptying).</summary>
+    Private Shared Sub ClearStrings(ByVal list As List(Of String))
+        If list IsNot Nothing Then list.Clear()
+    End Sub
 End Class
 End Namespace

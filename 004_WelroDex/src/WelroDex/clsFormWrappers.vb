@@ -34,6 +34,33 @@ Partial Public Class clsFormWrappers
         End Function
     End Class
 
+    ''' <summary>Column names the hourly staff cost report reads and filters on.</summary>
+    Friend NotInheritable Class FRGVarStuff
+        Private Sub New()
+        End Sub
+        ' The hour slot column: AddRow selects rows with "ForHour = ...".
+        Public Const FRGHourGroup As String = "ForHour"
+    End Class
+
+    ' Report id suffix, title and stored name of the timesheet adjustments report, set like the
+    ' other wrappers' (e.g. the penalties report).
+    Friend NotInheritable Class RptSfx
+        Private Sub New()
+        End Sub
+        Public Const Adj As String = "_Adj"
+    End Class
+
+    Friend NotInheritable Class Title
+        Private Sub New()
+        End Sub
+        Public Const TimeSheetAdj As String = "Timesheet Adjustments"
+    End Class
+
+    Friend NotInheritable Class rptName
+        Private Sub New()
+        End Sub
+        Public Const TimeSheetAdj As String = "Timesheet Adjustments"
+    End Class
 End Class
 
 End Namespace

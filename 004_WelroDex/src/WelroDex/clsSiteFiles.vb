@@ -192,7 +192,7 @@ Partial Public Class clsSiteFiles
     ''' Call this after Access2 is set.
     ''' </summary>
     Public Sub SetupDeptRestrictions()
-        If Not SiteFileFactory.RosterHelpers.SecurityEnabled Then
+        If Not CompilerShims.RosterHelpers.RestrictedDepartmentsUser Then
             DeptRestrictionActive = False
             AccessibleDeptCodes = New List(Of String)
         End If

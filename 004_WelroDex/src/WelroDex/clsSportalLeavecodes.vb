@@ -145,5 +145,11 @@ Namespace WelroDex
         Return DictListOfAccrualCodes
     End Function
 
+    ' Columns of the portal's LeaveCode table read above; named like its other columns ("viewable"
+    ' for isViewable, the field name otherwise).
+    Private Const IsBookableFN As String = "bookable"
+    Private Const ExcludeFromLeaveCapFN As String = "ExcludeFromLeaveCap"
+    Private Const AutoApprovalBookingonWeekendFN As String = "AutoApprovalBookingonWeekend"
+    Private Const AutoApprovalBookingonPubHolFN As String = "AutoApprovalBookingonPubHol"
 End Class
 End Namespace

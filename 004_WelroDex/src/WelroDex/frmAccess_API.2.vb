@@ -20,7 +20,7 @@ Partial Public Class frmAccess_API
         If AppSettings.ControlHelpers.CaptureInProgress Then
             grdSites.usrColHeaderHeight = grdSites.usrColHeaderHeight + 10
             For i = 0 To grdSites.usrColumns.Count - 1
-                ResizeGridColumn(grdSites, grdSites.usrColumns(i).Width + 40, i)
+                grdSites.ResizeColumn(grdSites.usrColumns(i).Width + 40, i)
             Next
         End If
 
@@ -70,7 +70,7 @@ Partial Public Class frmAccess_API
             cboSites.Items.Add(StringTable.StringTable.GetMessageText(211430))
             ' The main site is listed only if it is available and the app credential user appears
             ' in either list.
-            If Not cboSites.Items.Contains(_comodFiles.Access.MainSiteName) AndAlso IsMainSiteAvailable(_comodFiles.Access) Then
+            If Not cboSites.Items.Contains(_comodFiles.Access.MainSiteName) AndAlso _comodFiles.Access.MainSiteIsAvailable() Then
                 If SiteNames.Contains(_comodFiles.AppCredentials.Username) OrElse UserNames.Contains(_comodFiles.AppCredentials.Username) Then
                     cboSites.Items.Add(_comodFiles.Access.MainSiteName)
                 End If
@@ -106,12 +106,12 @@ Partial Public Class frmAccess_API
                 W1 = _comodMain.measureStringWidth(CStr(grdSites(0, x).Value), Fnt) + 15
                 If w < W1 Then w = W1
             Next
-            ResizeGridColumn(grdSites, w, 0)
+            grdSites.ResizeColumn(w, 0)
             ' The last column is left at its current width. Columns in between fit their header
             ' text only.
             For i = 1 To grdSites.usrColumns.Count - 2
                 W1 = _comodMain.measureStringWidth(grdSites.usrColumns(i).HeaderText, Fnt) + 15
-                ResizeGridColumn(grdSites, W1, i)
+                grdSites.ResizeColumn(W1, i)
             Next
         End If
     End Sub

@@ -205,7 +205,7 @@ Partial Public Class frmAccess_API
         ' Without reorder, rows are added for the main site, if available, and every site, then
         ' sorted by column 0.
         If Not reorder Then
-            If IsMainSiteAvailable(_comodFiles.Access) Then
+            If _comodFiles.Access.MainSiteIsAvailable() Then
                 Call RefreshUserRow(existingUser, _comodFiles.AppCredentials.Username, _comodFiles.Access.MainSiteName)
             End If
             For j = 0 To _comodFiles.Access.Sites.Count - 1
@@ -227,7 +227,7 @@ Partial Public Class frmAccess_API
 
             ' Sites the user already has come first, then all the others. In each group the main
             ' site comes before the rest.
-            If IsMainSiteAvailable(_comodFiles.Access) Then
+            If _comodFiles.Access.MainSiteIsAvailable() Then
                 If userList.Contains(_comodFiles.AppCredentials.Username) Then
                     Call RefreshUserRow(existingUser, _comodFiles.AppCredentials.Username, _comodFiles.Access.MainSiteName)
                 End If
@@ -238,7 +238,7 @@ Partial Public Class frmAccess_API
                 End If
             Next
 
-            If IsMainSiteAvailable(_comodFiles.Access) Then
+            If _comodFiles.Access.MainSiteIsAvailable() Then
                 If Not userList.Contains(_comodFiles.AppCredentials.Username) Then
                     Call RefreshUserRow(existingUser, _comodFiles.AppCredentials.Username, _comodFiles.Access.MainSiteName)
                 End If

@@ -22,12 +22,12 @@ Partial Public Class frmAccess_API
 
         ' Removal is blocked if the user can create admins at any listed site, or is an admin at a
         ' site missing from UserNames.
-        If Not Me.ValidateEmailAccess(CStr(Me.GetResourceString(211920))) Then
+        If Not Me.ValidateEmailAccess(CStr(StringTable.StringTable.GetMessageText(211920))) Then
             Exit Sub
         End If
 
         ' DefaultButton2 makes Cancel the default, so pressing Enter does not remove the user.
-        If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(Me.GetResourceString(211936) & sInfo.Email & Me.GetResourceString(23088)), MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) <> DialogResult.OK Then
+        If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(StringTable.StringTable.GetMessageText(211936) & sInfo.Email & StringTable.StringTable.GetMessageText(23088)), MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) <> DialogResult.OK Then
             Exit Sub
         Else
             changes = New SecurityUtilsv2_0.modAPISecurityv2_0.UserSiteAccessChanges
@@ -49,7 +49,7 @@ Partial Public Class frmAccess_API
                 ' Setting -1 makes OnAddUserClicked exit instead of indexing the removed item.
                 Me._selectedUserIndex = -1
                 Me.grdSites.usrRows.Clear()
-                MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(Me.GetResourceString(212004)), MsgBoxStyle.OkOnly, Nothing)
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(StringTable.StringTable.GetMessageText(212004)), MsgBoxStyle.OkOnly, Nothing)
             End If
         End If
     End Sub
@@ -68,17 +68,17 @@ Partial Public Class frmAccess_API
         For j As Integer = 0 To lastRow
             tag = CStr(Me.grdSites.usrRows(j).Tag)
             ' An index of -1 means the user has no entry for this site, and the row is skipped.
-            itemIndex = IndexOfUser(hgi, tag)
+            itemIndex = hgi.IndexOf(tag)
 
             If itemIndex <> -1 Then
                 ' The check stops at the first offending row. The message names that row's site,
                 ' taken from column 0.
                 If hgi.Items(itemIndex).Permissions.CanCreateAdmins Then
-                    MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(StringTable.StringTable.GetMessageText(212032) & email & CStr(Me.GetResourceString(212088)) & Me.grdSites(0, j).Value), MsgBoxStyle.OkOnly, Nothing)
+                    MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(StringTable.StringTable.GetMessageText(212032) & email & CStr(StringTable.StringTable.GetMessageText(212088)) & Me.grdSites(0, j).Value), MsgBoxStyle.OkOnly, Nothing)
                     Return False
                 ElseIf hgi.Items(itemIndex).Permissions.IsAdmin Then
                     If Not Me.UserNames.Contains(tag) Then
-                        MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(CStr(Me.GetResourceString(212032)) & email & StringTable.StringTable.GetMessageText(212136) & Me.grdSites(0, j).Value), MsgBoxStyle.OkOnly, Nothing)
+                        MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(CStr(StringTable.StringTable.GetMessageText(212032)) & email & StringTable.StringTable.GetMessageText(212136) & Me.grdSites(0, j).Value), MsgBoxStyle.OkOnly, Nothing)
                         Return False
                     End If
                 End If
@@ -95,7 +95,7 @@ Partial Public Class frmAccess_API
 
         ' The admin checks are skipped when the selected user is the signed-in user.
         If CType(Me.cboUsers.Items(Me._selectedUserIndex), frmAccess_API.UserInfo).Email <> _comodFiles.Access.UserName.ToLower() Then
-            If Not Me.ValidateEmailAccess(CStr(Me.GetResourceString(212186))) Then
+            If Not Me.ValidateEmailAccess(CStr(StringTable.StringTable.GetMessageText(212186))) Then
                 Exit Sub
             End If
         End If
@@ -142,7 +142,7 @@ Partial Public Class frmAccess_API
 
         If toggleon Then
             Me.grdSites(Me.PanelWidth, siteToAllAccess).Tag = New List(Of String)
-            Me.grdSites(Me.PanelWidth, siteToAllAccess).Value = Me.GetResourceString(211802)
+            Me.grdSites(Me.PanelWidth, siteToAllAccess).Value = StringTable.StringTable.GetMessageText(211802)
         End If
     End Sub
 
@@ -159,12 +159,12 @@ Partial Public Class frmAccess_API
             If CBool(lcVal) Then
                 lcState = StringTable.StringTable.GetMessageText(212294)
             Else
-                lcState = Me.GetResourceString(212280)
+                lcState = StringTable.StringTable.GetMessageText(212280)
             End If
-            lcMsg = CStr(Me.GetResourceString(212246) & lcState & Me.GetResourceString(212304))
+            lcMsg = CStr(StringTable.StringTable.GetMessageText(212246) & lcState & StringTable.StringTable.GetMessageText(212304))
 
             ' Answering No leaves the row unchanged.
-            If MessageDialogs.MessageBoxCompat.ShowMessage(Me, lcMsg, MsgBoxStyle.YesNo, Me.GetResourceString(212366)) <> DialogResult.Yes Then
+            If MessageDialogs.MessageBoxCompat.ShowMessage(Me, lcMsg, MsgBoxStyle.YesNo, StringTable.StringTable.GetMessageText(212366)) <> DialogResult.Yes Then
                 Exit Sub
             End If
 
@@ -241,10 +241,10 @@ Partial Public Class frmAccess_API
         ' Nothing is sent when there are no changes; the user is told so instead.
         If Me.HasAccessChanges(cUsrInfo, changes) Then
             If Me.SaveUserAccess(changes) Then
-                MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(Me.GetResourceString(212384)), MsgBoxStyle.OkOnly, Nothing)
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(StringTable.StringTable.GetMessageText(212384)), MsgBoxStyle.OkOnly, Nothing)
             End If
         Else
-            MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(Me.GetResourceString(212516)), MsgBoxStyle.OkOnly, Nothing)
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(StringTable.StringTable.GetMessageText(212516)), MsgBoxStyle.OkOnly, Nothing)
         End If
     End Sub
 

@@ -115,7 +115,7 @@ Partial Public Class frmAccess_API
       siteFound = False
       If Not cboSites.SelectedItem = StringTable.StringTable.GetMessageText(211430) Then
         For s = 0 To UserList.Items(u).Items.Count - 1
-          ip = GetSiteIndexByCode(_comodFiles.Access, UserList.Items(u).Items(s).Name)
+          ip = _comodFiles.Access.IndexOfSiteCode(UserList.Items(u).Items(s).Name)
           ' Codes with no matching site are skipped, not treated as a match.
           If ip = -1 Then Continue For
           If cboSites.SelectedItem = _comodFiles.Access.Sites(ip).Name Then
@@ -176,7 +176,7 @@ Partial Public Class frmAccess_API
 
       ' Clearing the signed-in user's own key also resets the token held for the current session.
       If obj.Email = _comodFiles.Access.UserName Then
-        SetMfaToken(_comodMain.BridaToAPIv2_0, "", Now)
+        _comodMain.BridaToAPIv2_0.SetMFAToken("", Now)
       End If
       obj.MFAIsSetUp = False
       t = StringTable.StringTable.GetMessageText(211108)

@@ -68,7 +68,7 @@ Partial Public Class frmBulkImport_API
         Select Case PayrollFormat
             Case enmPayrollFormat.ASCENDER
                 ' The blank entries in this list hold column positions between the named fields.
-                mHeadings.AddRange({ObsaTo.Core.StaffListItem.SysFields.EmpNo, ObsaTo.Core.StaffListItem.SysFields.Name, ObsaTo.Core.StaffListItem.SysFields.PosTitle, ObsaTo.Core.StaffListItem.SysFields.Area, "", ObsaTo.Core.StaffListItem.SysFields.PayGroup, "", ""})
+                mHeadings.AddRange({SysFields.EmpNo, SysFields.Name, SysFields.PosTitle, SysFields.Area, "", SysFields.PayGroup, "", ""})
                 For lngAltRate = 0 To mAltRates.Count - 1
                     ' The check skips a rate name that already exists, such as a system field or a
                     ' name shared by several groups. Blank headings are added with AddRange and
@@ -86,7 +86,7 @@ Partial Public Class frmBulkImport_API
         End Select
 
         If GarviDex.Custom.EnableFlareHRBulkStaffImport Then
-            mHeadings.AddRange({ObsaTo.Core.StaffListItem.SysFields.EmpNo, ObsaTo.Core.StaffListItem.SysFields.PayGroup, ObsaTo.Core.StaffListItem.SysFields.Award, ObsaTo.Core.StaffListItem.SysFields.Name, ObsaTo.Core.StaffListItem.SysFields.PosTitle, ObsaTo.Core.StaffListItem.SysFields.Area})
+            mHeadings.AddRange({SysFields.EmpNo, SysFields.PayGroup, SysFields.Award, SysFields.Name, SysFields.PosTitle, SysFields.Area})
         End If
 
         Me.AddHeadingToGrid()
@@ -105,7 +105,7 @@ Partial Public Class frmBulkImport_API
                     LocOpts.Control.LastSelectedMeridianDir = My.Computer.FileSystem.GetParentPath(ofdMain.FileName)
                 Catch
                 End Try
-                SaveLocOpts(Me)
+                _comodSerialise.WriteLocOpts(Me)
             Else
                 ' Cancelling the dialog closes the form before any file is read or audited.
                 Me.Close()
@@ -200,7 +200,7 @@ Partial Public Class frmBulkImport_API
             lngGroup = mAwardDetails.Values(lngGroupCount).GetPayGroupAt(Now())
             lngGroups = lngGroup.Groups.Count - 1
             For lngColGroup = 0 To lngGroups
-                lngCols = lngGroup.Columns._Count - 1
+                lngCols = lngGroup.Columns.Count - 1
                 For inColumn = 0 To lngCols
                     lngCol = lngGroup.Columns(inColumn)
                     ' Only columns flagged for an alternate rate become headings, and each name is
@@ -234,12 +234,12 @@ Partial Public Class frmBulkImport_API
         mAllowances = New List(Of String)
         For lngGroup = 0 To mAwardDetails.Values.Count - 1
             ldGroup = mAwardDetails.Values(lngGroup).GetPayGroupAt(Today)
-            For lngColGroup = 0 To ldGroup.Groups._Count - 1
-                inColumnsCount = ldGroup.Columns._Count - 1
+            For lngColGroup = 0 To ldGroup.Groups.Count - 1
+                inColumnsCount = ldGroup.Columns.Count - 1
                 For inGroupIndex = 0 To inColumnsCount
                     lngCol = ldGroup.Columns(inGroupIndex)
                     ' Only optional columns count as allowances.
-                    If lngCol.IsOpt() Then
+                    If lngCol.IsOpt Then
                         If Not mAllowances.Contains(lngCol.NameOrAlias) Then
                             mAllowances.Add(lngCol.NameOrAlias)
                         End If
@@ -251,5 +251,21 @@ Partial Public Class frmBulkImport_API
         mAllowances.Sort()
     End Sub
 
+    ''' <summary>
+    ''' The staff fields every import format shows under fixed headings.
+    ''' </summary>
+    Public NotInheritable Class SysFields
+        Public Const EmpNo As String = "Emp No"
+        Public Const Name As String = "Name"
+        Public Const PosTitle As String = "Position Title"
+        Public Const Area As String = "Area"
+        Public Const PayGroup As String = "Pay Group"
+        Public Const Award As String = "Award"
+    End Class
+
+    ''' <summary>
+    ''' The staff discount rate, which the restricted demonstration users are not shown.
+    ''' </summary>
+    Private Const colDisc As String = "Discount"
 End Class
 End Namespace

@@ -109,8 +109,8 @@ Partial Public Class frmBulkImport_API
         If Username = "payrolldemo" AndAlso GarviDex.ThisLocationIsPayrollBureau Then
             For i = 0 To GarviDex.Sites.Count - 1
 
-                Dim mCrls As New UserSettings
-                Dim mAllStaffList As New UserSettings
+                Dim mCrls As New ObsaTo.Core.UserSettings
+                Dim mAllStaffList As New ObsaTo.Core.UserSettings
                 Dim mCentralised As Boolean = GarviDex.CentralisedPayrollBureau AndAlso GarviDex.ThisLocationIsPayrollBureau
                 ReadUserSettingsAPI2_0(Nothing, GarviDex.Sites(i).SiteName, mCrls, mAllStaffList, True, mCentralised)
 
@@ -156,7 +156,7 @@ Partial Public Class frmBulkImport_API
                     Dim tmpID As String = ""
                     While True
                         If SendWebRequest(False, "https://api.flareapp.me/v1/employments/" & mEmps(i) & "?include=location:trading_as", tmpID, result) Then
-                            Dim details = JSONDeserialise(Of EmploymentDetails)(tmpID)
+                            Dim details = JSON_Deserialise(Of EmploymentDetails)(tmpID)
                             ' An empty location title ends the lookup with no site, so the
                             ' employee is skipped.
                             If details.location.title = "" Then
@@ -208,7 +208,7 @@ Partial Public Class frmBulkImport_API
                         ' This request is not retried on a rate limit. A failure leaves the names
                         ' blank, so the employee is dropped below.
                         If SendWebRequest(False, "https://api.flareapp.me/v1/employments/" & mEmps(i) & "?include=employee", tmpStaff2, result) = True Then
-                            Dim details = JSONDeserialise(Of FlareEmployeeContactDetails)(tmpStaff2)
+                            Dim details = JSON_Deserialise(Of FlareEmployeeContactDetails)(tmpStaff2)
                             tmpStaff.FirstName = details.firstName
                             tmpStaff.Surname = details.lastName
                             tmpStaff.DOB.Set = If(IsDate(details.dateOfBirth), True, False)
@@ -233,7 +233,7 @@ Partial Public Class frmBulkImport_API
                         Dim tmpPayroll As String = ""
                         While True
                             If SendWebRequest(False, "https://api.flareapp.me/v1/employments/" & mEmps(i) & "/payroll_details", tmpPayroll, result) = True Then
-                                Dim details = JSONDeserialise(Of PayrollDetails)(tmpPayroll)
+                                Dim details = JSON_Deserialise(Of PayrollDetails)(tmpPayroll)
                                 ' The first positive value wins, in this order: salary, then
                                 ' salary including super, then average hourly rate. If none is
                                 ' positive, BaseHourlyRate is left as it was.

@@ -137,7 +137,7 @@ Namespace WelroDex
                             ' LoadPayGroups must run before _comodFiles.Groups is stored under
                             ' this batch key, because the stored value is read from
                             ' _comodFiles.Groups.
-                            LoadPayGroups(_comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch)
+                            _comodSerialise.CentralisedReadPayGroups(_comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch)
                             payGroupsByBatch.Add(_comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch, _comodFiles.Groups)
                         End If
                         If Not sitePayGroupBatches.ContainsKey(If(_comodFiles.GarviDex.Sites(siteLoopIndex).SiteName = CStr(LookupByIndex(25274)), Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName)) Then
@@ -158,7 +158,7 @@ Namespace WelroDex
             For batchIndex = 0 To payGroupsByBatch.Count - 1
                 batchKey = payGroupsByBatch.Keys(batchIndex)
                 For groupIndex = 0 To payGroupsByBatch(batchKey).Current.Groups.Count - 1
-                    If UsesFixedHours(payGroupsByBatch(batchKey).Current.Groups(groupIndex)) Then
+                    If payGroupsByBatch(batchKey).Current.Groups(groupIndex).UsesFixedHours() Then
                         If Not fixedHoursGroups.Contains(payGroupsByBatch(batchKey).Current.Groups(groupIndex).Name) Then
                             fixedHoursGroups.Add(payGroupsByBatch(batchKey).Current.Groups(groupIndex).Name)
                         End If
@@ -374,7 +374,7 @@ Namespace WelroDex
                                                             ' mapping. With no mapping, or a blank one, the
                                                             ' allowance is removed from NotAllowed and so stays
                                                             ' on.
-                                                            newMapIndex = FindEmployeeMapIndex(_altMappings, allowedColumns(newAllowedIndex), _comodFiles.GarviDex.Sites(mainSiteIndex).PayGroupBatch)
+                                                            newMapIndex = MappingUtilsv2_0.modAPIMappingsv2_0.IndexOfEmployeeMap(_altMappings, allowedColumns(newAllowedIndex), _comodFiles.GarviDex.Sites(mainSiteIndex).PayGroupBatch)
                                                             If newMapIndex = -1 Then
                                                                 importedEmployee.NotAllowed.Remove(allowedColumns(newAllowedIndex))
                                                             ElseIf _altMappings.DBEmps.Keys(newMapIndex).EmployeeMap = "" Then
@@ -763,7 +763,7 @@ Namespace WelroDex
                                                 ' NotAllowed, which switches it back on.
                                                 For allowedIndex = 0 To allowedColumns.Count - 1
                                                     If importedEmployee.NotAllowed.Contains(allowedColumns(allowedIndex)) Then
-                                                        mapIndex = FindEmployeeMapIndex(_altMappings, allowedColumns(allowedIndex), payGroupBatch)
+                                                        mapIndex = MappingUtilsv2_0.modAPIMappingsv2_0.IndexOfEmployeeMap(_altMappings, allowedColumns(allowedIndex), payGroupBatch)
                                                         If mapIndex = -1 Then
                                                             If Not payrollEmployee.NotAllowed.Contains(allowedColumns(allowedIndex)) Then
                                                                 importedEmployee.NotAllowed.Remove(allowedColumns(allowedIndex))

@@ -223,7 +223,7 @@ Namespace WelroDex
                 ' This only applies to users who can see admin financials but are neither system
                 ' engineers nor administrators. Only the first column with a blank heading is
                 ' hidden.
-                If Not IsSystemEngineerUser(_zenrazoFiles.Access) AndAlso Not IsAdministratorUser(_zenrazoFiles.Access) AndAlso IsActionAllowed(_zenrazoFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+                If Not IsSystemEngineerUser(_comodFiles.Access) AndAlso Not _comodFiles.Access.IsAdmin() AndAlso IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
                     For col As Integer = 0 To lvwStaff.Columns.Count - 1
                         If lvwStaff.Columns(col).Text = "" Then
                             lvwStaff.Columns(col).Width = 0

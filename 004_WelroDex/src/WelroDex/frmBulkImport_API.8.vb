@@ -181,7 +181,7 @@ Partial Public Class frmBulkImport_API
                     ' Set before the upload so the saved audit carries the finish time.
                     _importAudit.ProcessFinished = Date.Now
 
-                    UploadStaffFile(_importAudit)
+                    _importAudit.UpLoadFile()
 
                 End If
             Catch ex As Exception

@@ -77,7 +77,7 @@ Namespace WelroDex
             nlvDelete.Columns.Clear()
             nlvInvalid.Columns.Clear()
 
-            Dim lastHeading As Integer = mHeadings.Length - 1
+            Dim lastHeading As Integer = mHeadings.Count - 1
             For i As Integer = 0 To lastHeading
                 ' Each column's key and text are the heading name, so columns can be found by
                 ' heading.

@@ -77,7 +77,7 @@ Partial Public Class frmDepartments_API
         Me.chkRosterByDept.Name = "chkRosterByDept"
         Me.chkRosterByDept.Size = New System.Drawing.Size(378, 204)
         Me.chkRosterByDept.TabIndex = 94
-        Me.chkRosterByDept.Title = "Roster By Department?"
+        Me.chkRosterByDept.Text = "Roster By Department?"
         '
         'btnMoveDeptDown
         '

@@ -137,7 +137,7 @@ Partial Public Class frmDepartments_API
         End If
 
         If (AppSettings.ControlHelpers.CaptureInProgress) Then
-            ApplyGridFontToForm(Me, Me.fgMain, Me.Font, 12.0F)
+            FontApplier.GridStyler.ApplyGridStyle(Me, Me.fgMain, Me.Font, 12.0F)
         End If
 
         ' Admins can always edit. Anyone else can edit unless DENY_ASSIGN_STAFF_DEPT applies.
@@ -146,16 +146,16 @@ Partial Public Class frmDepartments_API
         ' The images panel shows only when department images are on and clock-on prompts for a
         ' department.
         If (Not _comodFiles.GarviDex.Custom.UseDeptImages) Then
-            Me.pnlImages.Visible = False
+            Me.pnlImage.Visible = False
             Return
         End If
 
         If (_comodFiles.SiteSettings.PromptForDeptAtClockon = True) Then
-            Me.pnlImages.Visible = True
+            Me.pnlImage.Visible = True
             Return
         End If
 
-        Me.pnlImages.Visible = False
+        Me.pnlImage.Visible = False
 
     End Sub
 

@@ -82,7 +82,7 @@ Partial Public Class frmDepartments_API
                         ConvertFromclDepartments(T__N, Depts)
                     End If
                     SaveColours()
-                    SaveSiteSettings()
+                    WriteSiteSettingsForNewLook()
                 End Using
             Else
                 If Not Depts.CentralControl Then
@@ -97,7 +97,7 @@ Partial Public Class frmDepartments_API
         End If
 
         ' Runs on every saving path, including when no department settings were written.
-        SendLinkedRolesToSportal(Username, Depts)
+        modSportal.Send_LinkedRolesToSportal(Username, Depts)
 
         ' During capture every branch has already saved colours, so this writes them once on the
         ' other paths.
@@ -116,7 +116,7 @@ Partial Public Class frmDepartments_API
 
         For i = 0 To lvwDepartments.Items.Count - 1
             oItem = lvwDepartments.Items(i)
-            Colours.SetDepartmentColours(oItem.Text, oItem.ForeColor, oItem.BackColor)
+            Colours.SetDeptColours(oItem.Text, oItem.ForeColor, oItem.BackColor)
             oItem = Nothing
         Next
 

@@ -114,7 +114,7 @@ Partial Public Class frmDepartments_API
                         End If
                     End If
 
-                    AddDepartment(_comodFiles.Depts, item.Text, myobJob, parallelMyobJob, tagKey, tagValue, ratio, maxHours)
+                    _comodFiles.Depts.Add(item.Text, myobJob, parallelMyobJob, tagKey, tagValue, ratio, maxHours)
 
                     If deptImages.ContainsKey(item.Text) Then
                         ' This relies on AddDepartment appending, so the new department is the
@@ -152,7 +152,7 @@ Partial Public Class frmDepartments_API
             staffDepts = New APIUnorderedUniqueList(Of String)
 
             staffKey = Me.fgMain(gridRow, Me.ColumnIndex).ToString()
-            homeDept = CStr(LookupStringPair(Cloud.Session.modSession.Username, staffKey))
+            homeDept = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, staffKey)
             homeDeptChecked = False
 
             For deptIndex = 0 To _comodFiles.Depts.Items.Count - 1

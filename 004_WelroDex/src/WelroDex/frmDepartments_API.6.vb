@@ -55,12 +55,12 @@ Partial Public Class frmDepartments_API
 
         lvwDepartments.SelectedItems(0).Remove()
 
-        For intPosition = 0 To Me._comodFiles.Depts.Items.Count - 1
-            If Me._comodFiles.Depts.Items(intPosition).Name = strDepartment Then
+        For intPosition = 0 To _comodFiles.Depts.Items.Count - 1
+            If _comodFiles.Depts.Items(intPosition).Name = strDepartment Then
 
                 ' Exit For is needed because RemoveAt shifts later items while the loop bound was
                 ' fixed at the start. Only the first matching name is removed.
-                Me._comodFiles.Depts.Items.RemoveAt(intPosition)
+                _comodFiles.Depts.Items.RemoveAt(intPosition)
                 Exit For
 
             End If
@@ -95,9 +95,9 @@ Partial Public Class frmDepartments_API
         Else
             ' Both dialogs are used through the frmCreateDepartment type.
             If AppSettings.ControlHelpers.CaptureInProgress Then
-                _newDepartmentForm = New frmNewLookCreateDepartment(Me.lvwDepartments, True, True, MYOBEnabled(), GetParallelTrackCatNames(), IncludeMyobJobColumn, IncludeParallelMyobColumn)
+                _newDepartmentForm = New frmNewLookCreateDepartment(Me.lvwDepartments, True, True, GetTrackCatNames(), GetParallelTrackCatNames(), IncludeMyobJobColumn, IncludeParallelMyobColumn)
             Else
-                _newDepartmentForm = New frmCreateDepartment(Me.lvwDepartments, True, True, MYOBEnabled(), GetParallelTrackCatNames(), IncludeMyobJobColumn, IncludeParallelMyobColumn)
+                _newDepartmentForm = New frmCreateDepartment(Me.lvwDepartments, True, True, GetTrackCatNames(), GetParallelTrackCatNames(), IncludeMyobJobColumn, IncludeParallelMyobColumn)
             End If
         End If
 

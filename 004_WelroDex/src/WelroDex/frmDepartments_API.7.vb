@@ -46,10 +46,10 @@ Partial Public Class frmDepartments_API
             End If
         End If
 
-        InvokeSizeDepartmentColumns(Me)
+        SizeDepartmentColumns()
 
         If GarviDex.DepartmentOption = enmDeptOptions.NO_DEPARTMENTS Then
-            InvokeDisableDepartmentEditing(Me)
+            DisableDepartmentEditing()
             Me.chkRosterByDept.Checked(False) = False
         ElseIf GarviDex.DepartmentOption = enmDeptOptions.ALLOW_SETUP_AT_SITE Then
             ' If the tracking categories are not obtained, the form closes and no rows are filled.
@@ -64,7 +64,7 @@ Partial Public Class frmDepartments_API
 
             Me.chkRosterByDept.Checked(False) = Depts.Use
         Else
-            InvokeDisableDepartmentEditing(Me)
+            DisableDepartmentEditing()
         End If
 
         If GarviDex.DepartmentOption = enmDeptOptions.ALLOW_SETUP_AT_SITE Then
@@ -147,9 +147,9 @@ Partial Public Class frmDepartments_API
                 lvwItem.ForeColor = clrFore
             Next lp
 
-            InvokeDisableDepartmentEditing(Me)
+            DisableDepartmentEditing()
         Else
-            InvokeDisableDepartmentEditing(Me)
+            DisableDepartmentEditing()
         End If
 
         lngListCols = Me.lvwDepartments.Columns.Count - 1

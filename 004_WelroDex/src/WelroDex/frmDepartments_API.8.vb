@@ -172,5 +172,14 @@ Partial Public Class frmDepartments_API
     End Sub
 #End Region
 
+    ''' <summary>
+    ''' The captions of the payroll columns of the department list; which one is shown depends
+    ''' on the payroll format.
+    ''' </summary>
+    Private Const gsColFriendlyName As String = "Friendly Name"
+    Private Const gsColDeptCode As String = "Department Code"
+    Private Const gsColPayrollTax As String = "Payroll Tax"
+    Private Const gsExportToMYOB As String = "Export to MYOB"
+    Private Const gsColAccountCode As String = "Account Code"
 End Class
 End Namespace

@@ -12,7 +12,7 @@ Partial Public Class frmEmailRoster
 
     Public Function FixSiteName() As String
         Dim RosterName As String
-        RosterName = adpGeneral.ConnectionString
+        RosterName = Cloud.Session.modSession.Username
         ' Returns the text after the last "=", or the whole connection string when it has none.
         Return RosterName.Substring(RosterName.LastIndexOf("=") + 1)
     End Function

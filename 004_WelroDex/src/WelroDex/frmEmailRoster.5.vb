@@ -89,7 +89,7 @@ Partial Public Class frmEmailRoster
 
         ' The copy-to text is rewritten to use the same joining text that is used below to append
         ' it to the sender address.
-        txtCC.Text = Replace(txtCC.Text, StringTable.StringTable.GetMessageText(21468), StringTable.StringTable.GetMessageText(70308))
+        txtCC.Text = Strings.Replace(txtCC.Text, StringTable.StringTable.GetMessageText(21468), StringTable.StringTable.GetMessageText(70308))
 
         ' Options are reread before being changed, so WriteLocOpts saves these edits over the
         ' stored values.
@@ -133,8 +133,8 @@ Partial Public Class frmEmailRoster
             Dim SelectedDepts As New List(Of String)
             ' This department selection only filters the emails. The departments recorded as
             ' published are recomputed from the roster further down.
-            For DeptIndex As Integer = 0 To cboDepartments.SelectedItems.Count - 1
-                Dim Dept As String = CStr(cboDepartments.SelectedItems(DeptIndex))
+            For DeptIndex As Integer = 0 To cmbDeptList.SelectedItems.Count - 1
+                Dim Dept As String = CStr(cmbDeptList.SelectedItems(DeptIndex))
                 SelectedDepts.Add(Dept)
             Next
             PublishedDepartments = App.RosterHelpers.FilterDepartmentsForUser(SelectedDepts)
@@ -177,7 +177,7 @@ Partial Public Class frmEmailRoster
         End If
 
         Dim ErrorMessage As String = ""
-        Dim Sent As Boolean = EmailUtilsv2_0.modAPIEmailsv2_0.Send(_comodMain.WageLochAPIv2_0, modSession.Username, EmailMessages, ErrorMessage, 0L)
+        Dim Sent As Boolean = EmailUtilsv2_0.modAPIEmailsv2_0.Send(_comodMain.BridaToAPIv2_0, modSession.Username, EmailMessages, ErrorMessage, 0L)
         If Sent = False Then
             MessageBoxCompat.ShowMessage(Me, ErrorMessage, MsgBoxStyle.OkOnly, Nothing)
             ' When no staff were selected, a send failure is only reported and publishing

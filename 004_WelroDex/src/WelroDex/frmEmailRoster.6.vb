@@ -52,7 +52,7 @@ Partial Public Class frmEmailRoster
 
         ' AttachString is the recipient address: it is validated below and passed as the second
         ' argument of EmailMessage.
-        AttachString = ConvertStaffEntry(Staff)
+        AttachString = RosterRules2.StaffRosterHelpers.GetEntryEmail(Staff)
 
         If AttachString = "" Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, GetResourceObject(768008) & CurrSiteName & GetResourceObject(17374), MsgBoxStyle.OkOnly, Nothing)
@@ -91,7 +91,7 @@ Partial Public Class frmEmailRoster
         ' cal is filled by this call and written out as the calendar attachment for SEND, so this
         ' must run before that step. chk selects an offset of 7 or 0, and an even roster index is
         ' passed as its own flag.
-        EmailBody = mHours.Rows(StaffIndex).CreateEmailMessage(cal, currFirstDay, currLastDay, ReadRosterStartDate(Me),
+        EmailBody = mHours.Rows(StaffIndex).CreateEmailMessage(cal, currFirstDay, currLastDay, GetRosterStartDate(),
                                    If(chk, 7, 0), MySiteName, CurrSiteName, CType(Me.RosterType, WAPI.Core.RosterType), TemplateName,
                                    _emailWeekly, Me.cboRoster.SelectedIndex Mod 2 = 0, _comodFiles.GarviDex.Custom.SuppressNoShiftWhenEmailingRoster,
                                    RolesList, GetSplitBreakDifferential(_comodFiles.GarviDex), excludeHiddenUsers, EmailText,
@@ -136,7 +136,7 @@ Partial Public Class frmEmailRoster
                 SaveString = SaveString & StringTable.StringTable.GetMessageText(88914) & Staff.FirstName &
                              StringTable.StringTable.GetMessageText(4832) & Staff.Surname & GetResourceObject(768162)
 
-                Call New Utils().SaveTofile(Nothing, SaveString, ConvertCalendarToText(cal), False)
+                Call New Utils().SaveTofile(Nothing, SaveString, cal.ToString(), False)
                 ms.Attachments.Add(New WAPI.Core.EmailMessage.Attachment(SaveString))
 
             Catch
@@ -217,7 +217,7 @@ Partial Public Class frmEmailRoster
                                    RosterV1, Nothing, Nothing, RosterV2, Roster, False, False, False, True, True, False)
 
         ' The printable roster built from RosterV2 replaces the one ReadRoster filled.
-        Roster = CType(BuildPrintableRoster(StartDate, RosterV2), clRoster)
+        Roster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(StartDate, RosterV2)
         PrepareRosterForEmail(StartDate, Roster, Me.chkWeekByWeek.Checked, IsEvenWeek, ListOfChangedStaffCodes)
 
         _currentRoster = Roster

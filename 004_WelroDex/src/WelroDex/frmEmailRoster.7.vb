@@ -76,7 +76,7 @@ Partial Public Class frmEmailRoster
 
                     Dim StaffName As String = RosterHelpers.CurrentStaff(SI).FullName(Not LocOpts.ShowSurnameLast, True, False, False)
                     Dim email As String = StaffRosterHelpers.GetEntryEmail(RosterHelpers.CurrentStaff(SI))
-                    Dim StaffDepts As List(Of String) = StaffRosterHelpers.GetStaffDepartments(Username, RosterHelpers.CurrentStaff(SI).Code)
+                    Dim StaffDepts As List(Of String) = StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, RosterHelpers.CurrentStaff(SI).Code)
                     If StaffDepts IsNot Nothing Then StaffDepts.Sort()
                     If email <> "" Then
                         Dim row As C1.Win.C1FlexGrid.Row = grdMain.Rows.Add()
@@ -154,7 +154,7 @@ Partial Public Class frmEmailRoster
                         ' republishing is optional for this user and column 0 is visible.
                         grdMain(GRDROWS, StringTable.StringTable.GetMessageText(320574)) = True
                         grdMain(GRDROWS, StringTable.StringTable.GetMessageText(768174)) = False
-                        If RosterRepublishOptional(Username) Then
+                        If RosterRepublishOptional(Cloud.Session.modSession.Username) Then
                             If grdMain.Cols(0).Visible Then grdMain(GRDROWS, StringTable.StringTable.GetMessageText(768174)) = True
                         End If
                     Else
@@ -203,7 +203,7 @@ Partial Public Class frmEmailRoster
         If mbInitialised Then
             ' Must be set before LoadRosterDates, which uses it for the label text and the date
             ' list.
-            _emailWeekly = chkOnlyMature.Checked
+            _emailWeekly = chkWeekByWeek.Checked
             LoadRosterDates()
         End If
     End Sub
@@ -219,13 +219,13 @@ Partial Public Class frmEmailRoster
         RostersList = GetRosterFileDates(Me, RosterHelpers.RosterDate, RosterHelpers.IsLocked, False, _emailWeekly, True, Nothing, True, False, Nothing)
 
         If ControlHelpers.CaptureInProgress Then
-            ' During capture the list holds only the passed-in start date. When chkOnlyMature is
+            ' During capture the list holds only the passed-in start date. When chkWeekByWeek is
             ' visible and ticked, the start date plus 7 days is inserted first, so it becomes the
             ' selection.
             RostersList = New List(Of String)
             RostersList.Add(NewLookMtStartDate.ToString(StringTable.StringTable.GetMessageText(688938)))
-            If chkOnlyMature.Visible Then
-                If chkOnlyMature.Checked Then
+            If chkWeekByWeek.Visible Then
+                If chkWeekByWeek.Checked Then
                     Dim NextWeekStart As Date = NewLookMtStartDate.AddDays(7)
                     RostersList.Insert(0, NextWeekStart.ToString(StringTable.StringTable.GetMessageText(688938)))
                 End If
@@ -257,7 +257,7 @@ Partial Public Class frmEmailRoster
     Public Sub LoadDepartmentList()
         If Depts.Use = False Then
             cmbDeptList.Visible = False
-            lblDepts.Visible = False
+            lbldept.Visible = False
         Else
             'Reload filtered cmbdeptlist with accessible depts
             Dim UserIndex As Integer = Access.LoggedInUserIndex

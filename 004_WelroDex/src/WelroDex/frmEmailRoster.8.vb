@@ -198,7 +198,7 @@ Partial Public Class frmEmailRoster
 
         _comodSerialise.ReadRoster(Nothing, sStartDate, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, NewRoster, Nothing, Nothing, NewNewRoster, ChangedRoster, False, False, False, True, True, False)
 
-        ChangedRoster = BuildPrintableRoster(sStartDate, NewNewRoster)
+        ChangedRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(sStartDate, NewNewRoster)
 
         GenericXmlSerializer.SerializeObject(Of clRoster.clDay())(CurrentRoster.rawDays)
         GenericXmlSerializer.SerializeObject(Of clRoster.clDay())(ChangedRoster.rawDays)

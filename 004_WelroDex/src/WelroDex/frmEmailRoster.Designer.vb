@@ -15,7 +15,7 @@ Partial Class frmEmailRoster
         Me.btnOK = New System.Windows.Forms.Button
         Me.pnlRoster = New System.Windows.Forms.Panel
         Me.cmbDeptList = New ucChkcombo
-        Me.chkSendNoShift = New System.Windows.Forms.CheckBox
+        Me.chkSendNoShiftToOtherStaff = New System.Windows.Forms.CheckBox
         Me.Label1 = New System.Windows.Forms.Label
         Me.txtCC = New System.Windows.Forms.TextBox
         Me.lbldept = New System.Windows.Forms.Label
@@ -107,7 +107,7 @@ Partial Class frmEmailRoster
         '
         Me.pnlRoster.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.pnlRoster.Controls.Add(Me.cmbDeptList)
-        Me.pnlRoster.Controls.Add(Me.chkSendNoShift)
+        Me.pnlRoster.Controls.Add(Me.chkSendNoShiftToOtherStaff)
         Me.pnlRoster.Controls.Add(Me.Label1)
         Me.pnlRoster.Controls.Add(Me.txtCC)
         Me.pnlRoster.Controls.Add(Me.lbldept)
@@ -151,12 +151,12 @@ Partial Class frmEmailRoster
         '
         'chkSendNoShift
         '
-        Me.chkSendNoShift.Location = New System.Drawing.Point(669, 122)
-        Me.chkSendNoShift.Name = "chkSendNoShift"
-        Me.chkSendNoShift.Size = New System.Drawing.Size(177, 44)
-        Me.chkSendNoShift.TabIndex = 35
-        Me.chkSendNoShift.Text = ""
-        Me.chkSendNoShift.UseVisualStyleBackColor = True
+        Me.chkSendNoShiftToOtherStaff.Location = New System.Drawing.Point(669, 122)
+        Me.chkSendNoShiftToOtherStaff.Name = "chkSendNoShift"
+        Me.chkSendNoShiftToOtherStaff.Size = New System.Drawing.Size(177, 44)
+        Me.chkSendNoShiftToOtherStaff.TabIndex = 35
+        Me.chkSendNoShiftToOtherStaff.Text = ""
+        Me.chkSendNoShiftToOtherStaff.UseVisualStyleBackColor = True
         '
         'Label1
         '

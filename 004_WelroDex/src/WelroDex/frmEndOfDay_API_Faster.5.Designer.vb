@@ -2,8 +2,8 @@ Namespace WelroDex
 Partial Class frmEndOfDay_API_Faster
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents pbnotepad As System.Windows.Forms.PictureBox
+    Friend WithEvents pbnotepad As System.Windows.Forms.PictureBox
     Private WithEvents chkOnlyShowWorkedHours As CheckBox
-    Private WithEvents cboSort As ComboBox
+    Friend WithEvents cboSort As ComboBox
 End Class
 End Namespace

@@ -11,7 +11,7 @@ Partial Public Class frmExceptionReport
     Sub LoadStaffCombo(ByVal mstaff As clStaff, ByVal stfapi As ObsaTo.Core.StaffList)
         Dim cmb As ComboBox
 
-        mstaff = stfapi
+        mstaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(stfapi)
 
         ' The combo must already be bound to a DataTable with Code and FullName columns.
         Dim t As DataTable = cmbStaffList.DataSource

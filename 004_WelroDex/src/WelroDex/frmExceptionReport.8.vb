@@ -305,5 +305,26 @@ Partial Public Class frmExceptionReport
     Private Sub OnFifthHandlerNoOp(sender As Object, e As EventArgs)
     End Sub
 
+    ''' <summary>
+    ''' The columns of the site list and the staff column of the exceptions grid.
+    ''' </summary>
+    Private Const FLD_SITECODE As String = "SiteCode"
+    Private Const FLD_SITENAME As String = "Site Name"
+    Private Const FLD_SYD_HO_SITE As String = "Server Site"
+    Private Const FLD_EMP_NO As String = "Staff ID"
+
+    ''' <summary>
+    ''' Binds the staff combo to an empty table with the Code and FullName columns that
+    ''' LoadStaffCombo fills, selecting no one.
+    ''' </summary>
+    Public Sub LoadStaffList()
+        Dim staffTable As New DataTable
+        staffTable.Columns.Add("Code")
+        staffTable.Columns.Add("FullName")
+        cmbStaffList.DataSource = staffTable
+        cmbStaffList.DisplayMember = "FullName"
+        cmbStaffList.ValueMember = "Code"
+        cmbStaffList.SelectedIndex = -1
+    End Sub
 End Class
 End Namespace

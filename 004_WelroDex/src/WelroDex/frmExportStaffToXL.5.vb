@@ -32,12 +32,12 @@ Partial Public Class frmExportStaffToXL
         Dim drGroup As New List(Of DataRow)
 
         ' monitor perm
-        Dim lMonitor As Boolean = UserHasPermission(_comodFiles.Access _
-                                         , enumUserPerm.SEE_FINANCIALS)
+        Dim lMonitor As Boolean = _comodFiles.Access.Allowed( _
+                                         enumUserPerm.SEE_FINANCIALS)
 
 
-        Dim lShowOT As Boolean = UserHasPermission(_comodFiles.Access _
-                                                      , enumUserPerm.SEE_ADMIN_FINANCIALS)
+        Dim lShowOT As Boolean = _comodFiles.Access.Allowed( _
+                                                      enumUserPerm.SEE_ADMIN_FINANCIALS)
 
         _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
         CloneAccess(_comodFiles.Access)
@@ -106,9 +106,9 @@ Partial Public Class frmExportStaffToXL
                 ' load staff
                 oSF = CompilerShims.RosterHelpers.GetSiteFiles(Me, sSite, Nothing, Nothing)
 
-                If GetGarviDexSite(oSF) IsNot Nothing Then
+                If oSF.Site_GarviDex() IsNot Nothing Then
 
-                    oRes = GetStafflistSite(oSF)
+                    oRes = oSF.Site_Stafflist()
                     oEmp = ConvertToPrintingStaff(oRes)
 
 #Region " Convert Staff to DataTable "
@@ -195,7 +195,7 @@ Partial Public Class frmExportStaffToXL
                                             If oEntry.CentralOverrideEmailSet Then
                                                 drNew(sFieldName) = oEntry.CentralOverrideEmailValue
                                             Else
-                                                drNew(sFieldName) = ConvertEntry(oEntry)
+                                                drNew(sFieldName) = RosterRules2.StaffRosterHelpers.GetEntryEmail(oEntry)
                                             End If
                                         Catch ex As Exception
                                         End Try
@@ -250,7 +250,7 @@ Partial Public Class frmExportStaffToXL
                                             ' lShowOT is set, or when lMonitor is set and the
                                             ' entry is not active. For example, lShowOT False,
                                             ' lMonitor True and an active entry gives DBNull.
-                                            If lShowOT Or lMonitor And Not IsEntryActive(oEntry) Then
+                                            If lShowOT Or lMonitor And Not RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(oEntry) Then
                                                 drNew(sFieldName) = oEntry.BaseHourlyRate
                                             Else
                                                 drNew(sFieldName) = DBNull.Value
@@ -281,7 +281,7 @@ Partial Public Class frmExportStaffToXL
 
                                         ' Same test as the base rate, so alternative rows reveal
                                         ' no more pay data than the base row does.
-                                        If lShowOT Or lMonitor And Not IsEntryActive(oEntry) Then
+                                        If lShowOT Or lMonitor And Not RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(oEntry) Then
                                             drAlt(StrTab.GetMessageText(513840)) = oEntry.AltRates(nRate).Rate
                                         Else
                                             drAlt(StrTab.GetMessageText(513840)) = DBNull.Value
@@ -350,7 +350,7 @@ Partial Public Class frmExportStaffToXL
         ' Saving is allowed only once a list has been loaded.
         butSave.Enabled = True
 
-        tabControl.SelectedTab = tabPageStaff
+        SiteTabs.SelectedTab = tpstaff
 
     End Sub
 

@@ -150,7 +150,7 @@ Partial Public Class frmExportStaffToXL
             End Select
 
             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "The directory for Export to Excel cannot be found.  Please ensure Excel is installed on this computer and try again.", MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
-                fileUtils.OpenFile(dlg.FileName)
+                fileUtils.LaunchDoc(dlg.FileName)
             End If
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message & " Export was not completed.", MsgBoxStyle.OkOnly, Nothing)

@@ -14,7 +14,7 @@ Partial Class frmExportStaffToXL
         Me.grdsites = New C1.Win.C1FlexGrid.C1FlexGrid()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.chkSelSites = New System.Windows.Forms.CheckBox()
-        Me.tc = New System.Windows.Forms.TabControl()
+        Me.SiteTabs = New System.Windows.Forms.TabControl()
         Me.TabPage1 = New System.Windows.Forms.TabPage()
         Me.SplitContainer2 = New System.Windows.Forms.SplitContainer()
         Me.grdFields = New C1.Win.C1FlexGrid.C1FlexGrid()
@@ -36,7 +36,7 @@ Partial Class frmExportStaffToXL
         Me.SplitContainer1.SuspendLayout()
         CType(Me.grdsites, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Panel2.SuspendLayout()
-        Me.tc.SuspendLayout()
+        Me.SiteTabs.SuspendLayout()
         Me.TabPage1.SuspendLayout()
         CType(Me.SplitContainer2, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SplitContainer2.Panel1.SuspendLayout()
@@ -124,7 +124,7 @@ Partial Class frmExportStaffToXL
         '
         'SplitContainer1.Panel2
         '
-        Me.SplitContainer1.Panel2.Controls.Add(Me.tc)
+        Me.SplitContainer1.Panel2.Controls.Add(Me.SiteTabs)
         Me.SplitContainer1.Panel2.Controls.Add(Me.Panel3)
         Me.SplitContainer1.Size = New System.Drawing.Size(787, 286)
         ' Left panel width 130 matches grdsites. The right side gets 787 - 130 - 4 (splitter) =
@@ -170,15 +170,15 @@ Partial Class frmExportStaffToXL
         '
         'tc
         '
-        Me.tc.Controls.Add(Me.TabPage1)
-        Me.tc.Controls.Add(Me.tpstaff)
-        Me.tc.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.tc.Location = New System.Drawing.Point(0, 0)
-        Me.tc.Name = "tc"
+        Me.SiteTabs.Controls.Add(Me.TabPage1)
+        Me.SiteTabs.Controls.Add(Me.tpstaff)
+        Me.SiteTabs.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SiteTabs.Location = New System.Drawing.Point(0, 0)
+        Me.SiteTabs.Name = "tc"
         ' The form opens on the Save options tab.
-        Me.tc.SelectedIndex = 0
-        Me.tc.Size = New System.Drawing.Size(653, 244)
-        Me.tc.TabIndex = 0
+        Me.SiteTabs.SelectedIndex = 0
+        Me.SiteTabs.Size = New System.Drawing.Size(653, 244)
+        Me.SiteTabs.TabIndex = 0
         '
         'TabPage1
         '
@@ -326,7 +326,7 @@ Partial Class frmExportStaffToXL
         CType(Me.grdsites, System.ComponentModel.ISupportInitialize).EndInit()
         Me.Panel2.ResumeLayout(False)
         Me.Panel2.PerformLayout()
-        Me.tc.ResumeLayout(False)
+        Me.SiteTabs.ResumeLayout(False)
         Me.TabPage1.ResumeLayout(False)
         Me.SplitContainer2.Panel1.ResumeLayout(False)
         Me.SplitContainer2.Panel2.ResumeLayout(False)

@@ -206,7 +206,7 @@ Namespace WelroDex
                 iAm = 45
             End If
             For IDXLVI = 0 To 6
-                If App.RosterHelpers.RosterType = enumRosterGrouping.DAY Then
+                If App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                     ' In day grouping the headers are dates counted from RosterDate. The "/" in
                     ' the format becomes the current culture's date separator.
                     lvwSummary.Columns.Add(Format(App.RosterHelpers.RosterDate.AddDays(IDXLVI), "dd/MM/yyyy"), iAm, HorizontalAlignment.Center)
@@ -219,7 +219,7 @@ Namespace WelroDex
                     lvwSummary.Columns.Add("Week One", iAm, HorizontalAlignment.Center)
                 End If
                 For IDXLVI = 7 To 13
-                    If App.RosterHelpers.RosterType = enumRosterGrouping.DAY Then
+                    If App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                         lvwSummary.Columns.Add(Format(App.RosterHelpers.RosterDate.AddDays(IDXLVI), "dd/MM/yyyy"), iAm, HorizontalAlignment.Center)
                     Else
                         lvwSummary.Columns.Add(GetWeekdayNameFromIndex(IDXLVI, _comodFiles.GarviDex.StartingWeekDayIndex, True) & " Hours", iAm, HorizontalAlignment.Center)
@@ -330,7 +330,7 @@ Namespace WelroDex
             End If
 
             ' Day grouping fills from RosterDate; other groupings use the current time.
-            ross.FillFromRoster(If(App.RosterHelpers.RosterType = enumRosterGrouping.DAY, App.RosterHelpers.RosterDate, Now), mpayuse, App.RosterHelpers.CurrentStaff, mRoster, msDepartmentFilter,
+            ross.FillFromRoster(If(App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER, App.RosterHelpers.RosterDate, Now), mpayuse, App.RosterHelpers.CurrentStaff, mRoster, msDepartmentFilter,
                               _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff,
                               False, True)
 
@@ -341,7 +341,7 @@ Namespace WelroDex
                 iAm = 45
             End If
             For IDXLVI = 0 To 6
-                If App.RosterHelpers.RosterType = enumRosterGrouping.DAY Then
+                If App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                     lvwSummary.Columns.Add(Format(App.RosterHelpers.RosterDate.AddDays(IDXLVI), "dd/MM/yyyy"), iAm, HorizontalAlignment.Center)
                 Else
                     lvwSummary.Columns.Add(GetWeekdayNameFromIndex(IDXLVI, _comodFiles.GarviDex.StartingWeekDayIndex, True) & " Hours", iAm, HorizontalAlignment.Center)
@@ -352,7 +352,7 @@ Namespace WelroDex
                     lvwSummary.Columns.Add("Week One", iAm, HorizontalAlignment.Center)
                 End If
                 For IDXLVI = 7 To 13
-                    If App.RosterHelpers.RosterType = enumRosterGrouping.DAY Then
+                    If App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                         lvwSummary.Columns.Add(Format(App.RosterHelpers.RosterDate.AddDays(IDXLVI), "dd/MM/yyyy"), iAm, HorizontalAlignment.Center)
                     Else
                         lvwSummary.Columns.Add(GetWeekdayNameFromIndex(IDXLVI, _comodFiles.GarviDex.StartingWeekDayIndex, True) & " Hours", iAm, HorizontalAlignment.Center)
@@ -533,7 +533,7 @@ Namespace WelroDex
 
             lvwSummary.Clear()
 
-            ross.FillFromRosterAPIv2_0(Cloud.Session.modSession.Username, If(App.RosterHelpers.RosterType = enumRosterGrouping.DAY, App.RosterHelpers.RosterDate, Now), payUse, _comodFiles.StaffAPI, mRoster, msDepartmentFilter, _
+            ross.FillFromRosterAPIv2_0(Cloud.Session.modSession.Username, If(App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER, App.RosterHelpers.RosterDate, Now), payUse, _comodFiles.StaffAPI, mRoster, msDepartmentFilter, _
                               _comodFiles.GlobalSettings.Roster.SortPrintedRoster, _comodFiles.GlobalSettings.Roster.DoNotPrintUnassignedShiftsOnRoster, _comodFiles.GlobalSettings.Roster.AlwaysPrintAllStaff, False, True, False)
 
 
@@ -544,7 +544,7 @@ Namespace WelroDex
                 iAm = 45
             End If
             For IDXLVI = 0 To 6
-                If App.RosterHelpers.RosterType = enumRosterGrouping.DAY Then
+                If App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                     lvwSummary.Columns.Add(Format(App.RosterHelpers.RosterDate.AddDays(IDXLVI), "dd/MM/yyyy"), iAm, HorizontalAlignment.Center)
                 Else
                     lvwSummary.Columns.Add(GetWeekdayNameFromIndex(IDXLVI, _comodFiles.GarviDex.StartingWeekDayIndex, True) & " Hours", iAm, HorizontalAlignment.Center)
@@ -555,7 +555,7 @@ Namespace WelroDex
                     lvwSummary.Columns.Add("Week One", iAm, HorizontalAlignment.Center)
                 End If
                 For IDXLVI = 7 To 13
-                    If App.RosterHelpers.RosterType = enumRosterGrouping.DAY Then
+                    If App.RosterHelpers.RosterType = enumRosterType.NORMAL_ROSTER Then
                         lvwSummary.Columns.Add(Format(App.RosterHelpers.RosterDate.AddDays(IDXLVI), "dd/MM/yyyy"), iAm, HorizontalAlignment.Center)
                     Else
                         lvwSummary.Columns.Add(GetWeekdayNameFromIndex(IDXLVI, _comodFiles.GarviDex.StartingWeekDayIndex, True) & " Hours", iAm, HorizontalAlignment.Center)
@@ -1050,5 +1050,17 @@ Namespace WelroDex
 #End Region
 
 
-    End Class
+    
+
+        ''' <summary>
+        ''' The application's main window, the first form it opened (the roster form, or the
+        ''' new-look main form).
+        ''' </summary>
+        Private ReadOnly Property frmMain As Form
+            Get
+                If Application.OpenForms.Count = 0 Then Return Me
+                Return Application.OpenForms(0)
+            End Get
+        End Property
+End Class
 End Namespace

@@ -126,7 +126,7 @@ Partial Public Class frmJobsByRole
                                         Next
                                         For colIndex = 0 To sel.Columns.Count - 1
                                             Dim colMinutes As Double = 0
-                                            colMinutes = CType(GetSplitColumnMinutes(cnt.PaidSplits(pos), colIndex), clSubmitted.clTSCol).rawGetMinutes(0)
+                                            colMinutes = cnt.PaidSplits(pos).rawTSColumns(colIndex).rawGetMinutes(0)
                                             ' Minutes are rounded before converting. For example,
                                             ' 90.004 min becomes 90 min, which is 1.5 h.
                                             colMinutes = Math.Round(colMinutes, 2)
@@ -139,10 +139,10 @@ Partial Public Class frmJobsByRole
                                         ' shown on the department. Nothing is appended when the
                                         ' site has no allowance list.
                                         Dim jobCode As String = ""
-                                        If _departmentJobsBySite.ContainsKey(x) Then
-                                            Dim deptIndex As Integer = FindDepartmentIndex(_departmentJobsBySite(x).Items, Department)
+                                        If mslDepartments.ContainsKey(x) Then
+                                            Dim deptIndex As Integer = mslDepartments(x).IndexOf(Department)
                                             If deptIndex >= 0 Then
-                                                jobCode = _departmentJobsBySite(x).Items(deptIndex).MYOBJob
+                                                jobCode = mslDepartments(x).Items(deptIndex).MYOBJob
                                             End If
                                         End If
                                         If _allowancesByKey.ContainsKey(x) Then

@@ -24,7 +24,7 @@ Partial Public Class frmJobsByRole
     Public Sub LoadStaffCombo(mstaff As clStaff, stfapi As Core.StaffList)
 
         If mstaff Is Nothing Then
-            mstaff = stfapi
+            mstaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(stfapi)
         End If
 
         Dim cbo As ComboBox = Nothing
@@ -109,7 +109,7 @@ Partial Public Class frmJobsByRole
             shts.Sort()
         Next
 
-        mstaff = stfApi
+        mstaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(stfApi)
         mDate = Now
         sSiteName = App.RosterHelpers.DefaultSiteName
 
@@ -172,6 +172,29 @@ Partial Public Class frmJobsByRole
 
     End Sub
 
+    ''' <summary>
+    ''' The columns of the staff combo's table: the staff code it returns and the name it shows.
+    ''' </summary>
+    Private Const gblCodeLine As String = "Code"
+    Private Const gblUsernameLine As String = "FullName"
+
+    ''' <summary>
+    ''' Full stops are taken out of a code before it is used in a row filter.
+    ''' </summary>
+    Private Const g_chFullStop As Char = "."c
+
+    ''' <summary>
+    ''' True when the staff member is hidden from users without admin rights: a central override
+    ''' that is set decides, otherwise the site's own flag for the staff code.
+    ''' </summary>
+    Private Shared Function IsHiddenFromNonAdmin(ByVal staffExt As clStaffExt, ByVal entry As clStaff.Entry) As Boolean
+        If entry.CentralOverrideHideFromNonAdminUsersSet Then Return entry.CentralOverrideHideFromNonAdminUsersValue
+        If staffExt Is Nothing Then Return False
+        For Each item As clStaffExt.Entry In staffExt.Items
+            If item.Code = entry.Code Then Return item.hideFromNonAdminUsers
+        Next
+        Return False
+    End Function
 End Class
 
 End Namespace

@@ -38,7 +38,7 @@ Partial Public Class frmJobsByRole
         Dim Server As String = _comodFiles.AppCredentials.Server
         Dim Username As String = _comodFiles.AppCredentials.Username
         Dim InstallCode As String = _comodFiles.AppCredentials.InstallCode
-        Dim GarviDex As String = _comodFiles.GarviDex
+        Dim GarviDex As clGarviDexSettings = _comodFiles.GarviDex
 
         ' With any command-line arguments, at least five are expected: index 0 replaces the server
         ' and index 3 replaces the username.
@@ -197,7 +197,7 @@ Partial Public Class frmJobsByRole
 
                     ' The file is opened only if the user answers Yes.
                     If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Would you like to view the exported data now?", MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
-                        aUtils.SelectAndShowExcelFile(.FileName)
+                        aUtils.LaunchDoc(.FileName)
                     End If
 
                 Catch ex As Exception

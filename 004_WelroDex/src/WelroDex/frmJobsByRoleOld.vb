@@ -307,7 +307,7 @@ Partial Public Class frmJobsByRole
                 ' Each timesheet row carries its own run of days starting at the file date, so the
                 ' offset restarts for every row.
                 dayoffset = 0
-                IndexOfGroup4(ts.PayGroups, tsrow.PayGroup)
+                ts.PayGroups.IndexOfGroup(tsrow.PayGroup)
                 For Each tsday As clSubmitted.clDay In tsrow.Days
                     If DateAdd(DateInterval.Day, dayoffset, mDate) >= dtStart And DateAdd(DateInterval.Day, dayoffset, mDate) <= dtEnd Then
                         mykey = BuildKey(sitename, tsrow.StaffCode, DateAdd(DateInterval.Day, dayoffset, mDate))

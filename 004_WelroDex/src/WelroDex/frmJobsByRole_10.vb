@@ -20,7 +20,7 @@ Partial Public Class frmJobsByRole
         grdTimeSheets.ClearFilter()
         grdTimeSheets.SubtotalPosition = SubtotalPositionEnum.AboveData
 
-        grdTimeSheets.VisualStyle = VisualStyle.Office2010Blue
+        grdTimeSheets.VisualStyle = C1.Win.C1FlexGrid.VisualStyle.Office2010Blue
 
         With grdTimeSheets
             .Styles.Fixed.Font = New Font(grdTimeSheets.Font.Name, 12, FontStyle.Bold)

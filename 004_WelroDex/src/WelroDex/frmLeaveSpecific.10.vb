@@ -88,7 +88,7 @@ Partial Public Class frmLeaveSpecific
         If IsDirty And Not e.Button = Windows.Forms.MouseButtons.Right Then
             ApplyLeaveDates(CStr(cboStaff.KeyValue(cboStaff(False))), False, -1)
         Else
-            ApplyLeaveDates(CStr(GetSortKeyValue(cboStaff, cboStaff(False))), False, -1)
+            ApplyLeaveDates(CStr(cboStaff.KeyValue(cboStaff(False))), False, -1)
         End If
     End Sub
     Public Sub RosterStrip_copypastecut(ByVal Sender As System.Object, ByVal e As System.EventArgs)
@@ -101,7 +101,7 @@ Partial Public Class frmLeaveSpecific
     Public Sub RosterStrip_ActionClicked(ByVal Sender As System.Object)
         ' Strip actions change leave dates only when the form is dirty.
         If IsDirty Then
-            ApplyLeaveDates(CStr(GetSortKeyValue(cboStaff, cboStaff(False))), True, -1)
+            ApplyLeaveDates(CStr(cboStaff.KeyValue(cboStaff(False))), True, -1)
         End If
     End Sub
 

@@ -118,7 +118,7 @@ Partial Public Class frmLeaveSpecific
 
     Private Sub ShowLeaveTemplate(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim staffcode As String
-        staffcode = CStr(GetSortKeyValue(cboStaff, cboStaff(False)))
+        staffcode = CStr(cboStaff.KeyValue(cboStaff(False)))
         Dim roledat As List(Of clStaffExt.clShiftTemplate)
         If SiteSettings.LeaveTemplate.Use Then
             roledat = App.RosterHelpers.BuildShiftTemplates(staffcode)
@@ -145,7 +145,7 @@ Partial Public Class frmLeaveSpecific
             If SiteSettings.LeaveTemplate.Use = True Then
                 tstartdate = SiteSettings.LeaveTemplate.StartDate.ToString("dd dd MM yyyy")
             Else
-                Dim d1 As Date = ParseDate(Cloud.Session.modSession.Username, staffcode)
+                Dim d1 As Date = RosterRules2.StaffRosterHelpers.GetShiftTemplateStartDate(Cloud.Session.modSession.Username, staffcode)
                 tstartdate = d1.ToString("dd dd MM yyyy")
             End If
             .Text = " Leave template"
@@ -205,7 +205,7 @@ Partial Public Class frmLeaveSpecific
                 For iSplit As Integer = 0 To StoredOldLeaveSplit.ContainedSplits.Count - 1
                     Dim str1 As clRoster.clSplit = StoredOldLeaveSplit.ContainedSplits(iSplit)
                     'The code below here purpose is to split leave around Day off
-                    If PeriodContains(str1.Span, thispeid, True) = True Then
+                    If str1.Span.Contains(thispeid, True) = True Then
                         'Find the end time of the shift
                         Dim TempEndShiftTime As clTime = str1.Span.EndTime
                         str1.Span.EndTime = thispeid.StartTime
@@ -280,7 +280,7 @@ Partial Public Class frmLeaveSpecific
     ''' </summary>
     Private Sub ApplyRowTheme(ByVal i As Integer, ByVal TakeFromDayOffHighlightOfSplitCalandar As Boolean)
 
-        Dim staffRst As clsSkin2.clTheme = CType(FetchDefaultValue(), clsSkin2.clTheme)
+        Dim staffRst As clsSkin2.clTheme = Helpers2.SkinModule.CreateTheme()
         Dim c As Nullable(Of System.Drawing.Color)
         If TakeFromDayOffHighlightOfSplitCalandar = True Then
             c = GetDayOffForeColor()

@@ -125,8 +125,8 @@ Partial Public Class frmLeaveSpecific
             'only keep the requested staffer in the list
             For staffIndex = 0 To cboStaff.Count - 1
                 Do While staffIndex <= cboStaff.Count - 1
-                    If GetSortKeyValue(cboStaff, staffIndex) = StaffCode Then Exit Do
-                    RemoveSortKey(cboStaff, GetSortKeyValue(cboStaff, staffIndex))
+                    If cboStaff.KeyValue(staffIndex) = StaffCode Then Exit Do
+                    cboStaff.RemoveByKey(cboStaff.KeyValue(staffIndex))
                 Loop
             Next
 
@@ -207,9 +207,9 @@ Partial Public Class frmLeaveSpecific
         ' The all-departments entry is offered only to users without a department limit. An empty
         ' accessible-department list also counts as no limit.
         If Not _comodFiles.Access.RestrictDepartments OrElse
-           ReadSystemEngineerFlag(_comodFiles.Access) OrElse
+           _comodFiles.Access.IsSystemEngineer OrElse
            _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Count = 0 OrElse
-           InvokeAllDepartmentsAccessible(_comodFiles.Access) Then
+           _comodFiles.Access.AllDepartmentsAccessible() Then
 
             cboDepts.Add(StringTable.StringTable.GetMessageText(773964), CStr(GetLookupValue(597632)), GetLookupValue(773976), False)
         End If
@@ -220,9 +220,9 @@ Partial Public Class frmLeaveSpecific
         For d1 = 0 To D1Max
 
             ' Check if user is allowed to view department
-            If CanUserAccessDepartment(_comodFiles.Access,
+            If _comodMain.CheckUserAccessCanAccessDepartment(_comodFiles.Access,
                                        _comodFiles.Access.LoggedInUserIndex,
-                                       ReadSystemEngineerFlag(_comodFiles.Access),
+                                       _comodFiles.Access.IsSystemEngineer,
                                        _comodFiles.Depts.Items(d1).Name,
                                        App.RosterHelpers.DefaultSiteName) Then
 

@@ -76,7 +76,7 @@ Partial Public Class frmLeaveSpecific
                         ' department switches the department combo to theirs and is kept. CurrDept
                         ' then changes, so later staff are checked against the new department.
                         If Not PassesDept And Not ChangeFromCboDepts Then
-                            cboDepts.SelectByKey(CallStringHelper(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(iOrder).Code), False, False)
+                            cboDepts.SelectByKey(RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(iOrder).Code), False, False)
                             CurrDept = CStr(cboDepts.SelectedKey)
                             PassesDept = True
                         End If
@@ -130,7 +130,7 @@ Partial Public Class frmLeaveSpecific
             RefreshLeaveGrid()
 
             ' From here on, SelectedStaffCode holds the new staff's sort key.
-            SelectedStaffCode = CStr(GetSortKeyValue(cboStaff, cboStaff.SelectedIndex))
+            SelectedStaffCode = CStr(cboStaff.KeyValue(cboStaff.SelectedIndex))
 
             ShowAccruals(False)
 
@@ -190,7 +190,7 @@ Partial Public Class frmLeaveSpecific
 
         Me.Panel1.Visible = Not AppSettings.ControlHelpers.CaptureInProgress
 
-        If CheckComponentState(Me) Then
+        If ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then
             Exit Sub
         End If
 
@@ -284,9 +284,9 @@ Partial Public Class frmLeaveSpecific
         lc.Font = New Font(lc.Font, FontStyle.Bold)
 
         If Head Then
-            SetControlBounds(lc, X, 5, Y, 22)
+            lc.SetBounds(X, 5, Y, 22)
         Else
-            SetControlBounds(lc, X, 5, Y, 44)
+            lc.SetBounds(X, 5, Y, 44)
         End If
 
     End Sub
@@ -302,7 +302,7 @@ Partial Public Class frmLeaveSpecific
         ' field changed.
         _comodSerialise.ReadLocOpts(Me, "", "")
         _comodFiles.LocOpts.LastInsertIntoShiftMinutes = Minutes
-        SaveLocationOptions(Me)
+        _comodSerialise.WriteLocOpts(Me)
     End Sub
 
 End Class

@@ -15,12 +15,12 @@ Partial Public Class frmLeaveSpecific
         sngHours = 0
 
         For intSplitCount = 0 To objStrip.SplitCount - 1
-            sngHours = sngHours + CType(GetRosterSplit(objStrip, intSplitCount), clPeriod).Minutes / 60
+            sngHours = sngHours + objStrip.GetSplit(intSplitCount).Minutes / 60
             If _comodFiles.SiteSettings.Breaks.Use Then
                 ' The break applies only when a split is strictly longer than the threshold. With
                 ' a threshold of 300 and a break of 30, a 480-minute split counts 7.5 h, while a
                 ' 300-minute split counts the full 5 h.
-                If CType(GetRosterSplit(objStrip, intSplitCount), clPeriod).Minutes > _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan Then
+                If objStrip.GetSplit(intSplitCount).Minutes > _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan Then
                     sngHours = sngHours - _comodFiles.SiteSettings.Breaks.InsertMinutes / 60
                 End If
             End If
@@ -29,7 +29,7 @@ Partial Public Class frmLeaveSpecific
         ' Labels and totals update only when a staff member is selected.
         If cboStaff(False) >= 0 Then
             HoursLabels(intStripNumber).Text = Format(sngHours, CStr(GetLookupValue(17134)))
-            ApplyLeaveDates(CStr(GetSortKeyValue(cboStaff, cboStaff(False))), False, -1)
+            ApplyLeaveDates(CStr(cboStaff.KeyValue(cboStaff(False))), False, -1)
             CalculateLeaveTotals()
         End If
     End Sub
@@ -82,7 +82,7 @@ Partial Public Class frmLeaveSpecific
 
         RefreshAllDays()
         RefreshLeaveGrid()
-        ApplyLeaveDates(CStr(GetSortKeyValue(cboStaff, cboStaff(False))), False, -1)
+        ApplyLeaveDates(CStr(cboStaff.KeyValue(cboStaff(False))), False, -1)
     End Sub
 
     Private Sub RefreshAllDays()
@@ -124,7 +124,7 @@ Partial Public Class frmLeaveSpecific
             dtCheckIfLeaveDate = EndDate.AddDays(1)
         End If
 
-        FetchDefaultValue()
+        Helpers2.SkinModule.CreateTheme()
 
         If dtCheckIfLeaveDate > EndDate Then
             _rosterStrips(intStripNumber).Visible = False
@@ -148,7 +148,7 @@ Partial Public Class frmLeaveSpecific
             Next
 
             If objLeaveReq Is Nothing Then
-                ApplyRosterColours(_rosterStrips(intStripNumber), Color.Black, Color.GreenYellow)
+                _rosterStrips(intStripNumber).RefreshColours(Color.Black, Color.GreenYellow)
                 HoursLabels(intStripNumber).Text = ""
             Else
                 With objLeaveReq
@@ -156,7 +156,7 @@ Partial Public Class frmLeaveSpecific
 
                     ' A request with no splits looks the same as a day with no request.
                     If .Splits.Count = 0 Then
-                        ApplyRosterColours(_rosterStrips(intStripNumber), Color.Black, Color.GreenYellow)
+                        _rosterStrips(intStripNumber).RefreshColours(Color.Black, Color.GreenYellow)
                         HoursLabels(intStripNumber).Text = ""
                     Else
                         For intLeaveSplitCount = 0 To .Splits.Count - 1

@@ -195,14 +195,14 @@ Partial Public Class frmLeaveSpecific
         For iStrip = 0 To _rosterStrips.Length - 1
             ' Only strips that were created get the department.
             If _rosterStrips(iStrip) IsNot Nothing Then
-                ApplyDepartmentToNewSplits(_rosterStrips(iStrip), CurrentStaffName)
+                _rosterStrips(iStrip).SetDepartmentForNewSplits(CurrentStaffName)
             End If
         Next
 
         LoadStaff(False, True)
 
         ' Days and the grid are refreshed only when the reloaded staff list has entries.
-        If CountSortItems(cboStaff) > 0 Then
+        If cboStaff.Count > 0 Then
             RefreshAllDays()
             RefreshLeaveGrid()
         End If

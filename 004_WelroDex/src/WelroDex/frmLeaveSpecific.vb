@@ -141,5 +141,28 @@ Partial Public Class frmLeaveSpecific
     Friend Shared Function ReadToolTip(ByVal target As Object) As Object
         Return DirectCast(target, frmLeaveSpecific).MainToolTip
     End Function
+
+    Friend Shared Function ReadLeaveDate(ByVal leave As Object) As Date
+        Return DirectCast(leave, clsLeaveDates.clsLeaveDate).getDateOfLeave
+    End Function
+
+    ''' <summary>
+    ''' The text colour of a day off, drawn on the maroon day-off background.
+    ''' </summary>
+    Friend Shared Function GetDayOffForeColor() As Color
+        Return Color.White
+    End Function
+
+    ''' <summary>
+    ''' A date is shown as a day off when it is a public or local holiday.
+    ''' </summary>
+    Friend Shared Function TestDateRule(ByVal onDate As Date) As Boolean
+        If _comodFiles.PubHols IsNot Nothing AndAlso _comodFiles.PubHols.PubHolEntry(onDate) IsNot Nothing Then Return True
+        Return _comodFiles.LocHols IsNot Nothing AndAlso _comodFiles.LocHols.PubHolEntry(onDate) IsNot Nothing
+    End Function
+
+    Friend Shared Sub AttachClickHandler2(ByVal item As Object, ByVal handler As EventHandler)
+        AddHandler DirectCast(item, ToolStripItem).Click, handler
+    End Sub
 End Class
 End Namespace

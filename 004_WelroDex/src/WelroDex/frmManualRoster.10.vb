@@ -107,7 +107,7 @@ Partial Public Class frmManualRoster
             r = grdweek.Row
 
             ' Returns without change when the grid lacks the column named by resource 181262.
-            If GetColumnIndexByName(GetGridCols(grdweek), StringResources2.StringTable.GetMessageText(181262)) < 0 Then
+            If grdweek.Cols.IndexOf(StringResources2.StringTable.GetMessageText(181262)) < 0 Then
                 Exit Sub
             End If
 
@@ -155,7 +155,7 @@ Partial Public Class frmManualRoster
                     grdweek(row, col) = ""
                     SetGridCell(grdweek, row, col + 1, "")
                     grdweek(row, col + 2) = ""
-                    ApplyCellStyle(grdweek, row, col, DirectCast(GetGridStyles(grdweek), C1.Win.C1FlexGrid.CellStyleCollection)(StringResources2.StringTable.GetMessageText(702514)))
+                    grdweek.SetCellStyle(row, col, DirectCast(GetGridStyles(grdweek), C1.Win.C1FlexGrid.CellStyleCollection)(StringResources2.StringTable.GetMessageText(702514)))
                     grdweek.SetCellStyle(row, col + 1, DirectCast(GetGridStyles(grdweek), C1.Win.C1FlexGrid.CellStyleCollection)(StringResources2.StringTable.GetMessageText(702514)))
                     grdweek.SetCellStyle(row, col + 2, CType(GetCellStyleByName(grdweek.Styles, StringResources2.StringTable.GetMessageText(702514)), C1.Win.C1FlexGrid.CellStyle))
                 End If
@@ -164,9 +164,9 @@ Partial Public Class frmManualRoster
                     SetGridCell(grdweek, nextrow, col, "")
                     SetGridCell(grdweek, nextrow, col + 1, "")
                     SetGridCell(grdweek, nextrow, col + 2, "")
-                    ApplyCellStyle(grdweek, nextrow, col, GetCellStyleByName(grdweek.Styles, StringResources2.StringTable.GetMessageText(702514)))
+                    grdweek.SetCellStyle(nextrow, col, CType(GetCellStyleByName(grdweek.Styles, StringResources2.StringTable.GetMessageText(702514)), C1.Win.C1FlexGrid.CellStyle))
                     grdweek.SetCellStyle(nextrow, col + 1, CType(GetCellStyleByName(grdweek.Styles, StringResources2.StringTable.GetMessageText(702514)), C1.Win.C1FlexGrid.CellStyle))
-                    ApplyCellStyle(grdweek, nextrow, col + 2, GetCellStyleByName(GetGridStyles(grdweek), StringResources2.StringTable.GetMessageText(702514)))
+                    grdweek.SetCellStyle(nextrow, col + 2, CType(GetCellStyleByName(GetGridStyles(grdweek), StringResources2.StringTable.GetMessageText(702514)), C1.Win.C1FlexGrid.CellStyle))
                 End If
 
             End If

@@ -93,7 +93,7 @@ Partial Public Class frmManualRoster
 
                 ' Sorting makes the order of splits follow their times, not the order of the
                 ' source.
-                Shift.Splits.Sort(AddressOf clRoster.clSplit.SortSplitsByTime)
+                Shift.Splits.Sort(AddressOf clRoster.clRow.CompareSplit)
 
                 ' Published and department info are copied inside the shift loop, so a day with no
                 ' shifts keeps whatever the new roster starts with.
@@ -183,7 +183,7 @@ Partial Public Class frmManualRoster
                     Shift.Splits.Add(v2Split)
                 Next
 
-                Shift.Splits.Sort(AddressOf clRoster.clSplit.SortSplitsByTime)
+                Shift.Splits.Sort(AddressOf clRoster.clRow.CompareSplit)
 
                 RosterV2.Days(d).Published = RosterCloud.rawDays(day).Published
 
@@ -299,9 +299,9 @@ Partial Public Class frmManualRoster
         'put back Database independant settings/colours
         _comodFiles.Colours = DBIndependantColours
 
-        cboSites.DataSource = dtAllSites
-        cboSites.DisplayMember = CStr(LookupString(552988))
-        cboSites.ValueMember = StringTable.StringTable.GetMessageText(528106)
+        cmbSites.DataSource = dtAllSites
+        cmbSites.DisplayMember = CStr(LookupString(552988))
+        cmbSites.ValueMember = StringTable.StringTable.GetMessageText(528106)
 
     End Sub
 

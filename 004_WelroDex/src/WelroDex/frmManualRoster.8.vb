@@ -195,7 +195,7 @@ Partial Public Class frmManualRoster
         For SumRow = ThisGrid.Rows.Fixed + 1 To ThisGrid.Rows.Count - 1
             ' A cell that cannot be parsed is skipped and adds nothing to the day total.
             Try
-                TotalHours += ParseLegacyNumber(ThisGrid(SumRow, StringResources2.StringTable.GetMessageText(181262)))
+                TotalHours += ClockOnRoleReport.ParseNumber(ThisGrid(SumRow, StringResources2.StringTable.GetMessageText(181262)))
             Catch ex As Exception
             End Try
         Next
@@ -206,5 +206,86 @@ Partial Public Class frmManualRoster
         ThisGrid = Nothing
     End Sub
 
+    ''' <summary>
+    ''' A department or role chosen from the grid's menu: the split under the clicked cell takes
+    ''' it, and its department or role row shows it in that site's colours. Menu item names are
+    ''' the department or role prefix, the site code, the separator and the name, as
+    ''' LoadDeptandRoles builds them. A cell that is not part of a split is left alone.
+    ''' </summary>
+    Private Sub SetDeptRole(ByVal sender As Object, ByVal e As EventArgs)
+        Dim item As ToolStripItem = TryCast(sender, ToolStripItem)
+        If item Is Nothing Then Exit Sub
+        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = TryCast(cxtMenu.SourceControl, C1.Win.C1FlexGrid.C1FlexGrid)
+        If grid Is Nothing OrElse grid.Row < grid.Rows.Fixed OrElse grid.Col < 0 Then Exit Sub
+
+        Dim deptPrefix As String = StringResources2.StringTable.GetMessageText(702408)
+        Dim rolePrefix As String = StringResources2.StringTable.GetMessageText(702416)
+        Dim separator As String = CStr(LookupString(33444))
+        Dim isDepartment As Boolean = item.Name.StartsWith(deptPrefix)
+        Dim key As String = item.Name.Substring(If(isDepartment, deptPrefix, rolePrefix).Length)
+        Dim separatorAt As Integer = If(separator = "", -1, key.IndexOf(separator))
+        Dim siteCode As String = If(separatorAt < 0, "", key.Substring(0, separatorAt))
+        Dim value As String = If(separatorAt < 0, item.Text, key.Substring(separatorAt + separator.Length))
+
+        ' A split takes three rows (department, role, times) and its date column holds the split
+        ' on the times row; the clicked cell may be any of the three rows or the next two columns.
+        Dim timesRow As Integer = -1
+        Dim splitCol As Integer = -1
+        For col As Integer = grid.Col To Math.Max(grid.Col - 2, 0) Step -1
+            For row As Integer = grid.Row To Math.Min(grid.Row + 2, grid.Rows.Count - 1)
+                If TypeOf grid.GetUserData(row, col) Is Split Then
+                    timesRow = row
+                    splitCol = col
+                    Exit For
+                End If
+            Next
+            If timesRow >= 0 Then Exit For
+        Next
+        If timesRow < 2 Then Exit Sub
+
+        Dim theSplit As Split = DirectCast(grid.GetUserData(timesRow, splitCol), Split)
+        Dim targetRow As Integer
+        If isDepartment Then
+            theSplit.Department = value
+            targetRow = timesRow - 2
+        Else
+            theSplit.Role = value
+            targetRow = timesRow - 1
+        End If
+
+        Dim siteName As String = If(SiteNames.ContainsKey(siteCode), SiteNames(siteCode), "")
+        Dim styleName As String = siteCode & separator & value
+        For offset As Integer = 0 To 1
+            grid(targetRow, splitCol + offset) = If(siteName = "", "", siteName & CStr(LookupString(12150))) & value
+            If grdWeek1.Styles.Contains(styleName) Then
+                grid.SetCellStyle(targetRow, splitCol + offset, grdWeek1.Styles(styleName))
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The start date of the roster being edited, or no date before one is loaded.
+    ''' </summary>
+    Private Shared Function CurrentPayWeekStartDate(ByVal roster As ObsaTo.Core.Roster) As Date
+        If roster Is Nothing Then Return Date.MinValue
+        Return roster.StartDate
+    End Function
+
+    ''' <summary>
+    ''' The orders of the colour lists in the department and role menus: by name.
+    ''' </summary>
+    Private NotInheritable Class clFunctions
+        Public Shared Function SortDepts(ByVal x As clColours.clDeptColour, ByVal y As clColours.clDeptColour) As Integer
+            Return String.Compare(x.DepartmentName, y.DepartmentName, StringComparison.CurrentCultureIgnoreCase)
+        End Function
+
+        Public Shared Function SortRoles(ByVal x As clColours.clRoleColour, ByVal y As clColours.clRoleColour) As Integer
+            Return String.Compare(x.RoleName, y.RoleName, StringComparison.CurrentCultureIgnoreCase)
+        End Function
+
+        Public Shared Function SortGroups(ByVal x As clColours.clGroupColour, ByVal y As clColours.clGroupColour) As Integer
+            Return String.Compare(x.PayGroupColName, y.PayGroupColName, StringComparison.CurrentCultureIgnoreCase)
+        End Function
+    End Class
 End Class
 End Namespace

@@ -136,7 +136,7 @@ Public Class frmMeridian
 
             ' Validation stops at the first bad row, and nothing is written until every row
             ' passes.
-            If grd.Item(0, GridRow).Value = "" Then
+            If grd.usrCells(0, GridRow).Value = "" Then
 
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "You must select a type for row ", vbOKOnly, Nothing)
 
@@ -148,7 +148,7 @@ Public Class frmMeridian
             ' blank.
             If PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN Then
 
-                If grd.Item(1, GridRow).Value = "" Then
+                If grd.usrCells(1, GridRow).Value = "" Then
 
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, "You must enter the Description for row ", vbOKOnly, Nothing)
 
@@ -158,7 +158,7 @@ Public Class frmMeridian
 
             End If
 
-            If grd.Item(2, GridRow).Value = "" Then
+            If grd.usrCells(2, GridRow).Value = "" Then
 
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "You must specify a pay group for row ", vbOKOnly, Nothing)
 
@@ -171,14 +171,14 @@ Public Class frmMeridian
                 'an earlier row of the same type must not already cover this description
                 For PrevRow As Integer = 0 To GridRow - 1
 
-                    If grd.Item(0, GridRow).Value = grd.Item(0, PrevRow).Value Then
+                    If grd.usrCells(0, GridRow).Value = grd.usrCells(0, PrevRow).Value Then
 
                         ' Rows are checked in order, and a later row is rejected when an earlier
                         ' row of the same type already contains its description, ignoring case.
                         ' For example, an earlier "Senior Nurse" blocks a later "nurse".
-                        If grd.Item(1, PrevRow).Value.ToUpper.Contains(grd.Item(1, GridRow).Value.ToUpper) Then
+                        If grd.usrCells(1, PrevRow).Value.ToUpper.Contains(grd.usrCells(1, GridRow).Value.ToUpper) Then
 
-                            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "The description " & grd.Item(1, GridRow).Value & " is already covered by an earlier row of the same type.", vbOKOnly, Nothing)
+                            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "The description " & grd.usrCells(1, GridRow).Value & " is already covered by an earlier row of the same type.", vbOKOnly, Nothing)
 
                             Exit Sub
 
@@ -202,11 +202,11 @@ Public Class frmMeridian
 
             ' Only the first two characters of the chosen type are stored, so "FP - Final Pay
             ' Plan" is saved as "FP".
-            Translate.EmployTypePrefix = CStr(grd.Item(0, GridRow).Value.Substring(0, 2))
+            Translate.EmployTypePrefix = CStr(grd.usrCells(0, GridRow).Value.Substring(0, 2))
 
-            Translate.JobClassContains = CStr(grd.Item(1, GridRow).Value)
+            Translate.JobClassContains = CStr(grd.usrCells(1, GridRow).Value)
 
-            Translate.PayGroup = CStr(grd.Item(2, GridRow).Value)
+            Translate.PayGroup = CStr(grd.usrCells(2, GridRow).Value)
 
             Mappings.Meridian.Add(Translate)
 
@@ -325,11 +325,11 @@ Public Class frmMeridian
         ' then reinserted one place higher and keeps the focus.
         CurrentRow = grd.usrCurrentRowIndex - 1
 
-        ExcelType = CStr(grd.Item(0, CurrentRow + 1).Value)
+        ExcelType = CStr(grd.usrCells(0, CurrentRow + 1).Value)
 
-        Description = CStr(grd.Item(1, CurrentRow + 1).Value)
+        Description = CStr(grd.usrCells(1, CurrentRow + 1).Value)
 
-        PayGroup = CStr(grd.Item(2, CurrentRow + 1).Value)
+        PayGroup = CStr(grd.usrCells(2, CurrentRow + 1).Value)
 
         grd.usrCurrentRow.Remove()
 
@@ -352,11 +352,11 @@ Public Class frmMeridian
             ' the row that followed it. For example, row 2 of 5 goes back in at 3.
             CurrentRow = grd.usrCurrentRowIndex + 1
 
-            ExcelType = CStr(grd.Item(0, CurrentRow - 1).Value)
+            ExcelType = CStr(grd.usrCells(0, CurrentRow - 1).Value)
 
-            Description = CStr(grd.Item(1, CurrentRow - 1).Value)
+            Description = CStr(grd.usrCells(1, CurrentRow - 1).Value)
 
-            PayGroup = CStr(grd.Item(2, CurrentRow - 1).Value)
+            PayGroup = CStr(grd.usrCells(2, CurrentRow - 1).Value)
 
             grd.usrCurrentRow.Remove()
 

@@ -323,7 +323,7 @@ Partial Class frmMultiSiteTimeSheets
     End Function
 
     Friend Shared Sub SetControlDoubleBuffered(target As Object, value As Boolean)
-        DirectCast(target, System.Windows.Forms.Control).DoubleBuffered = value
+        DirectCast(target, frmMultiSiteTimeSheets).DoubleBuffered = value
     End Sub
 
     Friend Shared Sub SetFormStartPosition(target As Object, value As System.Windows.Forms.FormStartPosition)
@@ -432,7 +432,7 @@ Partial Class frmMultiSiteTimeSheets
     End Function
 
     Friend Shared Sub SetFormMaximizedBounds(target As Object, value As System.Drawing.Rectangle)
-        DirectCast(target, System.Windows.Forms.Form).MaximizedBounds = value
+        DirectCast(target, frmMultiSiteTimeSheets).MaximizedBounds = value
     End Sub
 
     ''' <summary>

@@ -119,7 +119,7 @@ Partial Public Class frmMultiSiteTimeSheets
                                 For pc = 0 To TimeSheet.Columns.Count - 1
                                     TotalPayableHrs += row1.TotalColumnMinutes(pc, "", -1)
                                 Next
-                                FindPayGroupIndex(TimeSheet.PayGroups, row1.PayGroup)
+                                TimeSheet.PayGroups.IndexOfGroup(row1.PayGroup)
 
                                 '*************************************
                                 ' Add charge hours
@@ -133,7 +133,7 @@ Partial Public Class frmMultiSiteTimeSheets
                                         hoursWork = 0.0
                                         For i = 0 To TimeSheet.Columns.Count - 1
                                             PayCategory = TimeSheet.Columns(i).Name
-                                            minutes = GetSplitMinutes(dayGet, i, "")
+                                            minutes = dayGet.GetSplitColumnMinutes(i, "")
                                             ' Worked time counts only columns included in the
                                             ' hours total. Paid time is the subset of those not
                                             ' excluded from hours paid, so paid never exceeds

@@ -141,7 +141,7 @@ Partial Public Class frmMultiSiteTimeSheets
             End If
         Next
 
-        ExecuteDeferredAction()
+        StartupHelpers.StartupTasks.RunStartupTask()
     End Sub
 
 End Class

@@ -71,7 +71,7 @@ Partial Public Class frmMultiSiteTimeSheets
         Next
 
         ' mstaff is ByVal, so rebuilding it here does not change the caller's variable.
-        mstaff = BuildStaffPrintList(stfAPI)
+        mstaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(stfAPI)
         dayNo = 0
         clockdate = GetCurrentTimestamp()
         ' Every key and site cell uses this default site name. SiteCode is used only for the clock
@@ -91,12 +91,12 @@ Partial Public Class frmMultiSiteTimeSheets
             ' and the final startup task are all skipped.
             If Not _comodSerialise.ReadRoster(Nothing, ct, mstaff, stfAPI, dap, Nothing, dap2, Nothing, Roster, False, True, False, True, True, False) Then Exit Sub
 
-            Roster = BuildRosterPrintList(ct, dap2)
+            Roster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(ct, dap2)
 
             ' Files dated on or before the cutoff from the string table are only written to the
             ' console and add nothing to the grid.
             If CDate(Format(ct, "d/MMM/yyyy")) <= CDate(StringTable.StringTable.GetMessageText(495918)) Then
-                WriteLineToConsole(ct)
+                Console.WriteLine(ct)
             Else
                 dayNo = 0
                 For Each rday In Roster.rawDays
@@ -125,7 +125,7 @@ Partial Public Class frmMultiSiteTimeSheets
                                     SplitsString = SplitsString & StringTable.StringTable.GetMessageText(12150)
                                 Next
 
-                                rMn = GetRosteredMinutes(rRw)
+                                rMn = rRw.TotalMinutesRostered
                                 ' All three passes build the key the same way, so the same staff
                                 ' and day land on one grid row whatever order the sources are read
                                 ' in.
@@ -288,7 +288,7 @@ Partial Public Class frmMultiSiteTimeSheets
                 ' Each row's days start at the file date, so the offset restarts for every staff
                 ' row.
                 dayNo = 0
-                FindPayGroupIndex(submittedTimes.PayGroups, sRow.PayGroup)
+                submittedTimes.PayGroups.IndexOfGroup(sRow.PayGroup)
 
                 For Each tday In sRow.Days
                     If DateAdd(DateInterval.Day, dayNo, clockdate) >= sdate And DateAdd(DateInterval.Day, dayNo, clockdate) <= edate Then

@@ -192,7 +192,7 @@ Partial Public Class frmMultiSiteTimeSheets
 
                 ' The offer to open the file comes only after the save succeeded.
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
-                    util.OpenApp(dlg.FileName)
+                    util.LaunchDoc(dlg.FileName)
                 End If
             Catch ex As Exception
                 Dim msg As String

@@ -34,7 +34,7 @@ Partial Public Class frmNewComboPopup
 
         fpnlList.Visible = True
 
-        Me.NewTitleBar1.Text = Language.GetText(443332)
+        Me.NewTitleBar1.Text = CStr(LookupItemByIndex(443332))
     End Sub
     Public Sub ClearOldControls()
         For i = 0 To ControlList.Count - 1
@@ -113,7 +113,7 @@ Partial Public Class frmNewComboPopup
             c.Text = Me.mParentCombo.GetItemText(item)
             ' Every control gets the widest measured text plus 10, so text measuring 84 gives a
             ' width of 94 for all of them. Equal widths make the wrapped panel line up in columns.
-            Me._maxTextWidth = Math.Max(Me._maxTextWidth, (GetPhysicalSizeOfString(util, Me.mParentCombo, c.Text).Width + 10))
+            Me._maxTextWidth = Math.Max(Me._maxTextWidth, (util.Textwidth(Me.mParentCombo, c.Text).Width + 10))
             c.Tag = item
             Me.ControlList.Add(c)
             Me.SortedControlList.Add(c)
@@ -173,7 +173,7 @@ Partial Public Class frmNewComboPopup
 
         If ChangeLayout Then
             For Each c In Me.ControlList
-                Me._maxTextWidth = Math.Max(Me._maxTextWidth, (GetPhysicalSizeOfString(util, Me.mParentCombo, c.Text).Width + 10))
+                Me._maxTextWidth = Math.Max(Me._maxTextWidth, (util.Textwidth(Me.mParentCombo, c.Text).Width + 10))
             Next
         End If
 

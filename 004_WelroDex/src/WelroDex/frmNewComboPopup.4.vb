@@ -43,12 +43,12 @@ Namespace WelroDex
 
           Dim task As Thread = New Thread(AddressOf closure.ClosureHandler)
           Dim threadfpnlList As Thread = New Thread(AddressOf closure.FilterContext.ApplyFilter2)
-          StartThread(task)
-          StartThread(threadfpnlList)
+          task.Start()
+          threadfpnlList.Start()
           ' Both threads are joined before the list is shown, so ApplyFilter returns only after
           ' both have finished.
-          JoinThread(task)
-          JoinThread(threadfpnlList)
+          task.Join()
+          threadfpnlList.Join()
 
           SetControlVisible(fpnlList, True)
         Else
@@ -75,7 +75,7 @@ Namespace WelroDex
 #Region "Control Event Handlers"
     Public Sub nchkCheckChanged(Sender As Object, e As EventArgs)
       If IsChecked(DirectCast(Sender, NewCheckBox)) Then
-        CallByName(Sender, StringResources2.StringTable.GetMessageText(28080), CallType.Let, GetButtonHoverColor())
+        CallByName(Sender, StringResources2.StringTable.GetMessageText(28080), CallType.Let, BUTTON_BLUE_HOVER)
         CallByName(Sender, StringResources2.StringTable.GetMessageText(28102), CallType.Let, GetWhiteColor())
       Else
         Sender.BackColor = BUTTON_BLUE_HOVER
@@ -174,7 +174,7 @@ Namespace WelroDex
           x.Checked = sender.Checked
 
           If IsChecked(x) Then
-            x.BackColor = GetButtonHoverColor()
+            x.BackColor = BUTTON_BLUE_HOVER
             x.ForeColor = GetWhiteColor()
           Else
             SetControlForeColor(x, BUTTON_BLUE_HOVER)
@@ -202,7 +202,7 @@ Namespace WelroDex
         ' reapplies the filter.
         _filterActive = Not _filterActive
         SetControlTag(nchkAlphaGroup, LookupItemByIndex(443480))
-        PumpMessages()
+        Application.DoEvents()
         SetControlCursor(Me, Cursors.WaitCursor)
         LoadControls(True)
         ApplyFilter()
@@ -223,7 +223,7 @@ Namespace WelroDex
       ' still prepared afterwards.
       Try
         w = GetControlCollection(fpnlList)(index)
-        newLocation = SubtractSize(GetControlLocation(w), New Size(GetScrollPosition(fpnlList)))
+        newLocation = GetControlLocation(w) - New Size(fpnlList.AutoScrollPosition)
         newLocation = newLocation - New Size(GetControlMargin(w).Left, 0)
         GetListPanel(Me).AutoScrollPosition = newLocation
         w.Focus()
@@ -261,7 +261,7 @@ Namespace WelroDex
           If GetFlagCount(mParentCombo._checkStates) = selectedCount Then
             ReturnStext = DirectCast(GetParentCombo(Me), NewCombo)._zeroSelectionText
           ElseIf selectedCount = 0 Then
-            ReturnStext = DirectCast(GetParentCombo(Me), NewCombo)._noSelectionText
+            ReturnStext = DirectCast(GetParentCombo(Me), NewCombo)._defaultSelectionText
           Else
             ReturnStext = w
           End If

@@ -169,5 +169,35 @@ Partial Public Class frmNewComboPopup
     Friend Shared Sub ClearControlList(ByVal list As Object)
         DirectCast(list, List(Of Control)).Clear()
     End Sub
+
+    Friend Shared Function GetParentCombo(ByVal target As Object) As NewCombo
+        Return DirectCast(target, frmNewComboPopup).mParentCombo
+    End Function
+
+    Friend Shared Function GetFlagCount(ByVal flags As Object) As Integer
+        Return DirectCast(flags, List(Of Boolean)).Count
+    End Function
+
+    Friend Shared Function GetFilterTimer(ByVal target As Object) As Timer
+        Return DirectCast(target, frmNewComboPopup).SearchTimer
+    End Function
+
+    Friend Shared Sub AddCheckedChangedHandler(ByVal checkBox As Object, ByVal handler As Object)
+        AddHandler DirectCast(checkBox, CheckBox).CheckedChanged, DirectCast(handler, EventHandler)
+    End Sub
+
+    Friend Shared Function InvokeMethod(ByVal method As Object, ByVal target As Object, ByVal arguments As Object()) As Object
+        Return DirectCast(method, Reflection.MethodInfo).Invoke(target, arguments)
+    End Function
+
+    ' The list panel stops laying out while its items are reshown or scrolled, and is laid out
+    ' and redrawn once afterwards.
+    Friend Shared Sub ResetControlStyle(ByVal panel As Object)
+        ControlTools.ControlLayout.BeginUpdate(DirectCast(panel, Control))
+    End Sub
+
+    Friend Shared Sub PrepareControl(ByVal panel As Object)
+        ControlTools.ControlLayout.EndUpdate(DirectCast(panel, Control))
+    End Sub
 End Class
 End Namespace

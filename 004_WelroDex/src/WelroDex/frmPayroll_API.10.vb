@@ -70,7 +70,7 @@ Namespace WelroDex
 
             siteSubclub = GarviDex.Sites(mainSiteIndex)
 
-            ReadPayGroups(siteSubclub.PayGroupBatch)
+            _comodSerialise.CentralisedReadPayGroups(siteSubclub.PayGroupBatch)
 
             ' store the base details for multi pay details access
             processTimesheet.PayGroups = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(Groups.GetPayGroupAt(p))
@@ -166,7 +166,7 @@ Namespace WelroDex
             GarviDex.StartingWeekDayIndex = weekdayIndex
 
             ' Clears the pay groups loaded from the main site's batch above.
-            ReadPayGroups("")
+            _comodSerialise.CentralisedReadPayGroups("")
 
             Return True
 

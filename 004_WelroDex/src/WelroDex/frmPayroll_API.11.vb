@@ -155,14 +155,14 @@ Partial Public Class frmPayroll_API
 
         If Not ReadStaff(Me, LoadSiteDepartments, CloudOnly, SiteName, Nothing, PrevStaff, Staff, ShowOptionForm, ExcludeTerminated, CentralisedStaffHasBeenUpdated, OrderStaffByAlphabeticalOrder, IncludeCasuals, LoadStaffInfo, LoadEmploymentConditions, StaffExt, Created) Then Exit Sub
 
-        GetPayGroupAtDate(_comodFiles.Groups, StartDate)
+        _comodFiles.Groups.GetPayGroupAt(StartDate)
 
         For StaffIndex As Integer = 0 To Staff.Items.Count - 1
             Dim S As ObsaTo.Core.StaffListItem = Staff.Items(StaffIndex)
 
             ' The pay level is settled first because the base and alternate rates below are worked
             ' out from it.
-            S.PayLevel = gGetPayLevelRateAndName(S.PayLevelAdjust, S.PayLevelAdjustDate, S.PayLevel)
+            S.PayLevel = _comodMain.GetPayLevel(S.PayLevelAdjust, S.PayLevelAdjustDate, S.PayLevel)
             S.BaseHourlyRate = GetBaseHourlyRate(Staff.Items(StaffIndex), StartDate, _comodFiles.PayLevels, _comodFiles.GarviDex, _comodFiles.PayLevelAutoAdjust, True, "")
             For AltRateIndex As Integer = 0 To S.AltRates.Count - 1
                 S.AltRates(S.AltRates.Keys(AltRateIndex)).Rate = GetAltHourlyRate(Staff.Items(StaffIndex), S.AltRates.Keys(AltRateIndex), StartDate, _comodFiles.PayLevels, _comodFiles.GarviDex, _comodFiles.PayLevelAutoAdjust, True, "")

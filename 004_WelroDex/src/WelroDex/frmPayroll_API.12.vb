@@ -103,7 +103,7 @@ Partial Public Class frmPayroll_API
         ' Every checked store must have the blue back colour. The first one that does not aborts
         ' the run, and any indices already collected are discarded.
         For lngItem = 0 To lvwStores.CheckedItems.Count - 1
-            If AreColorsDifferent(GetListItemBackColor(lvwStores.CheckedItems(lngItem)), BlueColor()) Then
+            If GetListItemBackColor(lvwStores.CheckedItems(lngItem)) <> Color.Blue Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.GetMessageText(365294) & strPayrollClass & CStr(LookupString(365210)) & lvwStores.CheckedItems(lngItem).Text & StringTable.GetMessageText(365336), MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             End If
@@ -149,7 +149,7 @@ Partial Public Class frmPayroll_API
 
                 If CurS.Rows.Count > 0 Then
                     ' Rows are sorted by the first column, the first name.
-                    SortSectionByColumn(CurS, 0)
+                    CurS.SortByColumn(0)
 
                     lngHrRtEnd = CurS.Rows.Count - 1
                     For ctr3 = 0 To lngHrRtEnd

@@ -300,5 +300,11 @@ Partial Public Class frmPayroll_API
 
 #End Region
 
+    ' The Xero employee listing is read as the staff import reads it: the same response node, the
+    ' same node label before each employee's number and the same message for an empty detail reply.
+    Private Shared ReadOnly sPayrollEmployeeDetailsAPIPrefix As String = Global.StringTable.StringTable.GetMessageText(176860)
+    Private Shared ReadOnly sPayrollEmployeeNodeIDStart As String = Global.StringTable.StringTable.GetMessageText(336970)
+    Private Shared ReadOnly sNoEmployeeDetailsFor As String = Global.StringTable.StringTable.GetMessageText(336988)
+
 End Class
 End Namespace

@@ -80,17 +80,17 @@ Partial Public Class frmPayroll_API
                  enmPayrollFormat.ATTACHE_SINGLE_FILE, enmPayrollFormat.XERO_API, enmPayrollFormat.RECKON, enmPayrollFormat.E_PAYDAY_CSV
                 ' If the dialog returns Nothing, both names stay empty and the run still goes on
                 ' to the store checks.
-                db = ShowPayrollFormatDialog(Me, GarvidexSettings.PayrollFormat)
+                db = PayrollExporter.CreateDB(Me, GarvidexSettings.PayrollFormat)
                 If db IsNot Nothing Then
-                    FileFormat = GetDatabaseOutputType(db)
-                    FileFormatForFolder = GetDatabaseAppTitle(db)
+                    FileFormat = db.OutputType()
+                    FileFormatForFolder = PayrollExporter.GetAppTitle(db)
                 End If
 
             Case Else
-                db = ShowPayrollFormatDialog(Me, GarvidexSettings.PayrollFormat)
+                db = PayrollExporter.CreateDB(Me, GarvidexSettings.PayrollFormat)
                 If db IsNot Nothing Then
-                    FileFormat = GetDatabaseOutputType(db)
-                    FileFormatForFolder = GetDatabaseAppTitle(db)
+                    FileFormat = db.OutputType()
+                    FileFormatForFolder = PayrollExporter.GetAppTitle(db)
                 End If
         End Select
 

@@ -59,7 +59,7 @@ Partial Public Class frmPayroll_API
 
     fR.Rows.Sort(s, False, False, False, False)
 
-    UpdateSubmittedWageRates(fR, s, KWB, fR.TimeSheetStartDate)
+    fR.UpdateWageRatesAndTerminations(s, KWB, fR.TimeSheetStartDate)
 
     pDepts = New List(Of String)
 

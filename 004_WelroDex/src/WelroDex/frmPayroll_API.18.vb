@@ -52,9 +52,9 @@ Partial Public Class frmPayroll_API
         If idx > 0 Then
             _comodFiles.GarviDex.StartingWeekDayIndex = idx - 1
         End If
-        ReadPayGroups(Ent)
+        _comodSerialise.CentralisedReadPayGroups(Ent)
         ' The pay group is the one in effect at b. sts gets its own clone of it.
-        pgrp = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(CType(GetPayGroupAtDate(_comodFiles.Groups, b), clGroups.clPayGroup))
+        pgrp = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(b))
         sc = allcr.StaffCode
         sts.PayGroups = _comodMain.Clone(Of ObsaTo.Core.PayGroup)(pgrp)
 
@@ -94,7 +94,7 @@ Partial Public Class frmPayroll_API
                     ' else ntp stays False, so every overlapping pair is reported.
                     If CompareStringValues(WelroDex.Cloud.Session.modSession.Username, LookupString(236252), False) = 0 OrElse WelroDex.Cloud.Session.modSession.Username = CStr(LookupString(370878)) Then
                         If CompareStringValues(dmys(dI).Role, "", False) <> 0 Then
-                            wpI = GetRoleIndex(sts.PayGroups, dmys(dI).Role, sh.PayGroup)
+                            wpI = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfRole(sts.PayGroups, dmys(dI).Role, sh.PayGroup)
                             If wpI <> -1 Then
                                 For wpC As Integer = 0 To sts.PayGroups.Roles(wpI).Rules.Count - 1
                                     wpopt = sts.PayGroups.Roles(wpI).Rules(wpC).Col
@@ -111,7 +111,7 @@ Partial Public Class frmPayroll_API
                             If rlI <> -1 Then
                                 For rlC As Integer = 0 To GetRuleCount(sts.PayGroups.Roles(rlI).Rules) - 1
                                     rlcol = sts.PayGroups.Roles(rlI).Rules(rlC).Col
-                                    colI = GetColumnIndex(allts.PayGroups, rlcol)
+                                    colI = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfColumn(allts.PayGroups, rlcol)
                                     If colI <> -1 Then
                                         If Not ntp Then
                                             ntp = allts.PayGroups.Columns(colI).NotToPayroll
@@ -128,8 +128,8 @@ Partial Public Class frmPayroll_API
                         If Not ntp Then
                             SetDataRowValue(rw, StringTable.StringTable.GetMessageText(272234), nm)
                             SetDataRowValue(rw, LookupString(131624), FormatValue(b.AddDays(tcI), StringTable.StringTable.GetMessageText(131112)))
-                            SetDataRowValue(rw, StringTable.StringTable.GetMessageText(272280), ConcatenateStrings(New String() {CStr(GetFullSiteNameByKey(_comodFiles.GarviDex, subgr_code)), StringTable.StringTable.GetMessageText(4824), CStr(FormatValue(mys(sp).StartTime, StringTable.StringTable.GetMessageText(67500))), CStr(LookupString(25248)), CStr(FormatValue(mys(sp).EndTime, LookupString(67500))), If(CompareStringValues(mys(sp).ReallocatedFrom, "", False) <> 0, StringTable.StringTable.GetMessageText(272616) & CStr(GetFullSiteNameByKey(_comodFiles.GarviDex, mys(sp).ReallocatedFrom)) & CStr(LookupString(16844)), "")}))
-                            SetDataRowValue(rw, StringTable.StringTable.GetMessageText(272348), ConcatenateStrings(New String() {CStr(GetFullSiteNameByKey(_comodFiles.GarviDex, dest_code)), CStr(LookupString(4824)), CStr(FormatValue(dmys(dI).StartTime, LookupString(67500))), CStr(LookupString(25248)), CStr(FormatValue(dmys(dI).EndTime, LookupString(67500))), If(CompareStringValues(dmys(dI).ReallocatedFrom, "", False) <> 0, CStr(LookupString(272616)) & CStr(GetFullSiteNameByKey(_comodFiles.GarviDex, dmys(dI).ReallocatedFrom)) & StringTable.StringTable.GetMessageText(16844), "")}))
+                            SetDataRowValue(rw, StringTable.StringTable.GetMessageText(272280), ConcatenateStrings(New String() {CStr(_comodFiles.GarviDex.GetFullSiteName(subgr_code)), StringTable.StringTable.GetMessageText(4824), CStr(FormatValue(mys(sp).StartTime, StringTable.StringTable.GetMessageText(67500))), CStr(LookupString(25248)), CStr(FormatValue(mys(sp).EndTime, LookupString(67500))), If(CompareStringValues(mys(sp).ReallocatedFrom, "", False) <> 0, StringTable.StringTable.GetMessageText(272616) & CStr(_comodFiles.GarviDex.GetFullSiteName(mys(sp).ReallocatedFrom)) & CStr(LookupString(16844)), "")}))
+                            SetDataRowValue(rw, StringTable.StringTable.GetMessageText(272348), ConcatenateStrings(New String() {CStr(_comodFiles.GarviDex.GetFullSiteName(dest_code)), CStr(LookupString(4824)), CStr(FormatValue(dmys(dI).StartTime, LookupString(67500))), CStr(LookupString(25248)), CStr(FormatValue(dmys(dI).EndTime, LookupString(67500))), If(CompareStringValues(dmys(dI).ReallocatedFrom, "", False) <> 0, CStr(LookupString(272616)) & CStr(_comodFiles.GarviDex.GetFullSiteName(dmys(dI).ReallocatedFrom)) & StringTable.StringTable.GetMessageText(16844), "")}))
                             AddDataRow(GetTableRows(dt), rw)
                         End If
                     End If
@@ -161,9 +161,9 @@ Partial Public Class frmPayroll_API
 
             ' Once its splits are moved, the source shift is removed and the collated day is
             ' emptied. This happens for every day, even a day with no splits.
-            shI = GetShiftIndex(GetDayByDate(allts.Days, dayDate), sc)
+            shI = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(CType(GetDayByDate(allts.Days, dayDate), ObsaTo.Core.Timesheet.Day), sc)
             If shI <> -1 Then
-                RemoveShiftAt(CType(GetDayByDate(allts.Days, dayDate), ObsaTo.Core.Timesheet.Day).Shifts, shI)
+                CType(GetDayByDate(allts.Days, dayDate), ObsaTo.Core.Timesheet.Day).Shifts.RemoveAt(shI)
             End If
             allcr.Days(tcI).Shift = New ObsaTo.Core.Timesheet.Shift
         Next
@@ -219,8 +219,8 @@ Partial Public Class frmPayroll_API
                     For splI As Integer = GetSplitCount(dshift.Splits) - 1 To 0 Step -1
                         dur = dshift.Splits(splI).EndTime - dshift.Splits(splI).StartTime
                         If dur.TotalMinutes = 0 Then
-                            If GetSplitColMinutes(dshift.Splits(splI)) = 0.0F Then
-                                RemoveSplitAt(dshift.Splits, splI)
+                            If TimesheetUtilsv2_0._Split.modAPISplit.GetColMinutes(dshift.Splits(splI)) = 0.0F Then
+                                dshift.Splits.RemoveAt(splI)
                             End If
                         End If
                     Next

@@ -159,5 +159,18 @@ Partial Class frmPayroll_API
 
     End Sub
 
+    ''' <summary>
+    ''' The column names of the reallocation table that CreateReallocationTable builds, by what each
+    ''' column holds here: the staff member, the day, and the two overlapping shifts.
+    ''' </summary>
+    Private NotInheritable Class ReallocationColumnNames
+        Public ReadOnly Staff As String = Global.StringTable.StringTable.GetMessageText(272234)
+        Public ReadOnly [Date] As String = Global.StringTable.StringTable.GetMessageText(131624)
+        Public ReadOnly Shift1 As String = Global.StringTable.StringTable.GetMessageText(272280)
+        Public ReadOnly Shift2 As String = Global.StringTable.StringTable.GetMessageText(272348)
+    End Class
+
+    Private ReadOnly mCN As New ReallocationColumnNames
+
 End Class
 End Namespace

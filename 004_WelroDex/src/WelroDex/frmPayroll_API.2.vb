@@ -24,7 +24,7 @@ Partial Public Class frmPayroll_API
 		End If
 		' Credentials are forced on every call; only the control re-enable depends on
 		' ChangeUserName.
-		ForceLoginCredentials("", strUser, "", True)
+		Cloud.Session.modSession.ForceLoginDetails("", strUser, "", True)
 		're-enable the locked controls if requested
 		If ChangeUserName = True Then
 			_comodLockForm.ForceReEnableControls(Nothing)

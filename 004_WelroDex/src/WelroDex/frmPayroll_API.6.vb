@@ -57,7 +57,7 @@ Namespace WelroDex
 
             ' BuildPayrollRows adds its errors to this table for every item, and they are shown
             ' once after the loop.
-            errorTable = CType(GetCurrentSession(), DataTable)
+            errorTable = TimesheetImport.PayrollTimesheetImporter.CreateReallocationTable()
 
             For itemIndex = 0 To payItems.Count - 1
                 siteStaff = New StaffList
@@ -103,11 +103,11 @@ Namespace WelroDex
                     ' Rows whose staff code is not in this site's staff list are left as they are.
                     If staffIndex <> -1 Then
                         ' The staff member's home site is the first entry in their Sites list.
-                        staffHomeSite = CStr(ConvertToString(GetUniqueStringAt(siteStaff.Items(staffIndex).Sites, 0)))
+                        staffHomeSite = CStr(ConvertToString(siteStaff.Items(staffIndex).Sites(0)))
                         ' A row stays on this timesheet if the staff member belongs here or the
                         ' row has no split-column minutes. Only rows that stay are cleaned; all
                         ' others are moved.
-                        If staffHomeSite = payItems(itemIndex).SiteName OrElse GetSplitColumnMinutes(row, payItems(itemIndex).TimesheetToUpdate) = 0 Then
+                        If staffHomeSite = payItems(itemIndex).SiteName OrElse row.GetSplitColumnMinutesAndAdjustments(payItems(itemIndex).TimesheetToUpdate) = 0 Then
                             ' Remove the empty split parts
                             For dayIndex = 0 To 13
                                 If row.Days(dayIndex).Shift IsNot Nothing Then
@@ -118,7 +118,7 @@ Namespace WelroDex
                                     For splitIndex = collatedShift.Splits.Count - 1 To 0 Step -1
                                         shiftLengthTS = collatedShift.Splits(splitIndex).EndTime - collatedShift.Splits(splitIndex).StartTime
                                         If shiftLengthTS.TotalMinutes = 0 Then
-                                            If GetSplitColMinutes(collatedShift.Splits(splitIndex)) = 0 Then
+                                            If TimesheetUtilsv2_0._Split.modAPISplit.GetColMinutes(collatedShift.Splits(splitIndex)) = 0 Then
                                                 collatedShift.Splits.RemoveAt(splitIndex)
                                             End If
                                         End If
@@ -172,7 +172,7 @@ Namespace WelroDex
                             If Not handled Then
                                 If Not skipRow Then
                                     ' The staff member's site is not being processed, so remember it for the warning
-                                    fullSiteName = CStr(GetFullSiteNameByKey(_comodFiles.GarviDex, staffHomeSite))
+                                    fullSiteName = _comodFiles.GarviDex.GetFullSiteName(staffHomeSite)
                                     If Not otherSiteNames.Contains(fullSiteName) Then
                                         otherSiteNames.Add(fullSiteName)
                                     End If
@@ -230,7 +230,7 @@ Namespace WelroDex
                         For partIndex = timesheetShift.Splits.Count - 1 To 0 Step -1
                             shiftLengthTS = timesheetShift.Splits(partIndex).EndTime - timesheetShift.Splits(partIndex).StartTime
                             If shiftLengthTS.TotalMinutes <> 0 Then
-                                If GetSplitColMinutes(timesheetShift.Splits(partIndex)) <> 0 Then
+                                If TimesheetUtilsv2_0._Split.modAPISplit.GetColMinutes(timesheetShift.Splits(partIndex)) <> 0 Then
                                     allReallocated = False
                                     Exit For
                                 End If
@@ -253,7 +253,7 @@ Namespace WelroDex
             ' Report any errors
             If errorTable.Rows.Count > 0 Then
                 Global.MessageDialogs.MessageBoxCompat.ShowMessage(Me, Global.StringTable.StringTable.GetMessageText(272034), MsgBoxStyle.Critical, Nothing)
-                ProcessDataTable(errorTable)
+                TimesheetImport.PayrollTimesheetImporter.ShowPrintPreview(errorTable)
             End If
 
             ' True is returned even when rows were logged to the error table.

@@ -50,7 +50,7 @@ Partial Public Class frmPayroll_API
         ' Pay groups are read for this department only. They are read again with an empty name
         ' near the end.
         _comodSerialise.CentralisedReadPayGroups(DepartmentName)
-        PayGroupObj = CType(ConvertPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(dateCanonicalDate)), Core.PayGroup)
+        PayGroupObj = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertFromOldPayGroupFormat(_comodFiles.Groups.GetPayGroupAt(dateCanonicalDate))
 
         staffCodeOnRow = listAPICollated(iRow).StaffCode
         objNewTS.PayGroups = _comodMain.Clone(Of Core.PayGroup)(PayGroupObj)
@@ -117,7 +117,7 @@ Partial Public Class frmPayroll_API
 
             ' After copying, the staff member's shift is taken off the source day; -1 means they
             ' had none that day.
-            newStaffCodeDay = GetShiftIndex(objTS.Days(dateCal), staffCodeOnRow)
+            newStaffCodeDay = TimesheetUtilsv2_0._Day.modAPIDay.IndexOfShift(objTS.Days(dateCal), staffCodeOnRow)
             If newStaffCodeDay <> -1 Then
                 objTS.Days(dateCal).Shifts.RemoveAt(newStaffCodeDay)
             End If
@@ -146,7 +146,7 @@ Partial Public Class frmPayroll_API
                             ' A split is removed only if it has zero length and also no column
                             ' minutes.
                             If splitDuration.TotalMinutes = 0 Then
-                                If GetSplitColMinutes(dayShift.Splits(x)) = 0.0F Then
+                                If TimesheetUtilsv2_0._Split.modAPISplit.GetColMinutes(dayShift.Splits(x)) = 0.0F Then
                                     dayShift.Splits.RemoveAt(x)
                                 End If
                             End If

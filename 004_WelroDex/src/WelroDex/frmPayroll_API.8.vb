@@ -104,13 +104,13 @@ Partial Public Class frmPayroll_API
             ' written but before any item is marked Success.
             If _comodFiles.LocOpts.Control.MeridianContractorsPath = "" OrElse _
                 Not My.Computer.FileSystem.DirectoryExists(_comodFiles.LocOpts.Control.MeridianContractorsPath) Then
-                GetFolderBrowser(Me).Description = StringTable.StringTable.GetMessageText(362848)
-                If GetFolderBrowser(Me).ShowDialog(Me) <> DialogResult.Cancel Then
+                Me.fbdMain.Description = StringTable.StringTable.GetMessageText(362848)
+                If Me.fbdMain.ShowDialog(Me) <> DialogResult.Cancel Then
                     ' Options are reloaded before the new path is set and saved, so the reload
                     ' cannot overwrite the chosen folder.
                     _comodSerialise.ReadLocOpts(Me, "", "")
-                    _comodFiles.LocOpts.Control.MeridianContractorsPath = GetFolderBrowser(Me).SelectedPath
-                    SaveFormOptions(Me)
+                    _comodFiles.LocOpts.Control.MeridianContractorsPath = Me.fbdMain.SelectedPath
+                    _comodSerialise.WriteLocOpts(Me)
                 Else
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(362984), MsgBoxStyle.OkOnly, Nothing)
                     RemoveHandler oAlsatia.GetStaffFile, AddressOf ReadStaffMember

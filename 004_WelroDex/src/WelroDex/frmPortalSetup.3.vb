@@ -13,7 +13,7 @@ Partial Public Class frmPortalSetup
     ''' </summary>
     Sub LoadInfo()
 
-        Dim securitytbl As DataTable = Get_SportalTable(StringResources2.StringTable.GetMessageText(726120) & LookupResourceString(89064) & SqlQuoter.Squote(_selectedStaffName))
+        Dim securitytbl As DataTable = Get_SportalTable(StringResources2.StringTable.GetMessageText(726120) & LookupResourceString(89064) & _nameFormatter.Squote(_selectedStaffName))
         ' A missing table and an empty result are both treated as an unknown user.
         If securitytbl Is Nothing OrElse securitytbl.Rows.Count = 0 Then
 

@@ -134,7 +134,7 @@ Partial Public Class frmPortalSetup
 
         dtrCurrentRoster = Nothing
         Try
-            dtrCurrentRoster = ConnectDB.LoadData(sql)
+            dtrCurrentRoster = Get_SportalTable(sql)
 
         Catch ex As Exception
 
@@ -147,5 +147,30 @@ Partial Public Class frmPortalSetup
 
 #End Region
 
+
+    ''' <summary>
+    ''' The email details tab is offered while leave (in either setup mode) or unavailability is
+    ''' switched on, the same test that shows the approval panel; it keeps its place among the
+    ''' tabs of the current mode. Before a mode is chosen only the welcome tab shows, and nothing
+    ''' changes.
+    ''' </summary>
+    Private Sub HideShowTabEmailDetails()
+        Dim tabs As System.Collections.Generic.List(Of TabPage) = If(Me.rdAdvanced.Checked, _adminTabs, _staffTabs)
+        If tabs Is Nothing OrElse Not Me.tbsPortalSetup.TabPages.Contains(Me.tabManagementSetup) Then Exit Sub
+
+        Dim wanted As Boolean = rdExp_YesLeave.Checked OrElse rd_Yes_Allowleave.Checked OrElse rd_Yes_Unavailability.Checked
+        If Not wanted Then
+            If Me.tbsPortalSetup.TabPages.Contains(Me.tabEmailDetails) Then Me.tbsPortalSetup.TabPages.Remove(Me.tabEmailDetails)
+            Exit Sub
+        End If
+        If Me.tbsPortalSetup.TabPages.Contains(Me.tabEmailDetails) Then Exit Sub
+
+        Dim position As Integer = 0
+        For Each page As TabPage In tabs
+            If page Is Me.tabEmailDetails Then Exit For
+            If Me.tbsPortalSetup.TabPages.Contains(page) Then position += 1
+        Next
+        Me.tbsPortalSetup.TabPages.Insert(position, Me.tabEmailDetails)
+    End Sub
 End Class
 End Namespace

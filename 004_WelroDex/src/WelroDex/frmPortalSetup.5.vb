@@ -124,8 +124,8 @@ Partial Public Class frmPortalSetup
         qry &= CStr(LookupResourceString(737094))
         qry &= StringResources2.StringTable.GetMessageText(737156)
         qry &= StringResources2.StringTable.GetMessageText(737244)
-        ' Both _nameFormatter and _selectedStaffName must be assigned before this call, or it
-        ' throws before any query runs.
+        ' _selectedStaffName must be assigned before this call, or it throws before any query
+        ' runs.
         qry &= StringResources2.StringTable.GetMessageText(737462) & _nameFormatter.Squote(_selectedStaffName.ToString)
         qry &= CStr(LookupResourceString(737580))
         qry &= CStr(LookupResourceString(737762))

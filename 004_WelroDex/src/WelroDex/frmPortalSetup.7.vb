@@ -124,13 +124,13 @@ Partial Public Class frmPortalSetup
             emaillst.Department = siteemailsdg(row, deptcol).ToString
             emaillst.WhenChanged = Now.ToString(Global.StringTable.StringTable.GetMessageText(738554))
             emaillst.WhoChanged = CStr(GetCurrentUserName(_comodFiles.Access))
-            AddOrUpdateApprovalPerson(emaillst)
+            emaillst.DoAddUpdate()
 
             ' Only the type and address change here. Site, department, name and timestamps carry
             ' over from the first record, so each grid row yields two records.
             emaillst.EmailType = Global.StringTable.StringTable.GetMessageText(78944)
             emaillst.ApprovalEmailAddr = siteemailsdg(row, secondemailcol).ToString
-            AddOrUpdateApprovalPerson(emaillst)
+            emaillst.DoAddUpdate()
         Next
         siteemailsdg = Nothing
 
@@ -167,7 +167,7 @@ Partial Public Class frmPortalSetup
                 emaillst.WhoChanged = CStr(GetCurrentUserName(_comodFiles.Access))
             Catch ex As Exception
             End Try
-            AddOrUpdateApprovalPerson(emaillst)
+            emaillst.DoAddUpdate()
         Next
         siteemailsdg = Nothing
 

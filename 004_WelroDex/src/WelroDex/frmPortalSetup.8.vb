@@ -127,7 +127,7 @@ Namespace WelroDex
                     End If
 
                     .DelayLeaveRequestNotifications = If(chkBatchLeaveEmails.Checked, "-1", "0")
-                    .DelayLeaveRequestEmailingUntil = SecondsToTimeSpan(2.0)
+                    .DelayLeaveRequestEmailingUntil = TimeSpan.FromSeconds(2.0)
 
                     intMaxLeavePerDay = 0
                     If rdExpress.Checked Then
@@ -162,8 +162,8 @@ Namespace WelroDex
                     .AllowStaffNotesToEmployer = If(rdYesStaffNotes.Checked, "-1", "0")
                     .EmailStaffNotesToEmployer = If(chkEmailStaffNotes.Checked, "-1", "0")
                     .StaffNotesToEmployerEmail = txtAdminStaffnotes.Text
-                    .UpdateRosterOnShiftSwap = ConvertBoolToYesNo(chkUpdateRosterforShiftSwap.Checked)
-                    .EnableShiftSwapForStaff = ConvertBoolToYesNo(chkStaffShiftSwapRequests(False))
+                    .UpdateRosterOnShiftSwap = modSportal_SharedClasses.BoolToYN(chkUpdateRosterforShiftSwap.Checked)
+                    .EnableShiftSwapForStaff = modSportal_SharedClasses.BoolToYN(chkStaffShiftSwapRequests(False))
                     .EmailSwapRequestTo = txtEmailEmpSwapRequestTo.Text.Trim
                     .PushSwapRequestsTo = Trim(txtPushEmpSwapRequestTo.Text)
 
@@ -186,7 +186,7 @@ Namespace WelroDex
 
                     .LateClockSettingsJson = strLateClkAlert
 
-                    RunDbUpdate(oSite, clsDbUpdate.UpdateTypes.Edit)
+                    oSite.DoUpdate(clsDbUpdate.UpdateTypes.Edit)
 
                 End With
 
@@ -479,14 +479,14 @@ Namespace WelroDex
                     strSQL &= StringTable.GetMessageText(739562)
                     strSQL &= StringTable.GetMessageText(739724)
                     strSQL &= StringTable.GetMessageText(739816)
-                    strSQL = strSQL & StringTable.GetMessageText(81306) & QuoteSqlString(_nameFormatter, _nameFormatter.EscapeSql(_selectedStaffName))
+                    strSQL = strSQL & StringTable.GetMessageText(81306) & _nameFormatter.Squote(_nameFormatter.EscapeSql(_selectedStaffName))
                     strSQL &= StringTable.GetMessageText(739864)
                     strSQL &= StringTable.GetMessageText(739976)
                     strSQL &= StringTable.GetMessageText(740036)
                     strSQL &= StringTable.GetMessageText(740094)
                     strSQL &= StringTable.GetMessageText(739724)
                     strSQL &= StringTable.GetMessageText(740202)
-                    strSQL = strSQL & StringTable.GetMessageText(81306) & QuoteSqlString(_nameFormatter, _nameFormatter.EscapeSql(_selectedStaffName))
+                    strSQL = strSQL & StringTable.GetMessageText(81306) & _nameFormatter.Squote(_nameFormatter.EscapeSql(_selectedStaffName))
                 End If
 
                 modSportal.Run_SportalSqlCmd(strSQL)

@@ -43,7 +43,7 @@ Partial Public Class frmPortalSetup
     Private _staffTabs As List(Of TabPage)
     Private _adminTabs As List(Of TabPage)
 
-    Private _nameFormatter As Utils
+    Private _nameFormatter As New Utils
     Private _ebUtils As ebutils
     Private _customerSitesList As cls_WlCustomerSitesList
 
@@ -134,5 +134,31 @@ Partial Public Class frmPortalSetup
     Friend Shared Function GetYesRosterRadio(ByVal target As Object) As Object
         Return DirectCast(target, frmPortalSetup).rd_Yes_Roster
     End Function
+
+    Friend Shared Function GetCountsPanel(ByVal target As Object) As Panel
+        Return DirectCast(target, frmPortalSetup).divgrid
+    End Function
+
+    Friend Shared Function GetStaffNotesPanel(ByVal target As Object) As Panel
+        Return DirectCast(target, frmPortalSetup).staffnotesemail_div
+    End Function
+
+    Friend Shared Function GetStaffNotesEmailsGrid(ByVal target As Object) As C1.Win.C1FlexGrid.C1FlexGrid
+        Return DirectCast(target, frmPortalSetup).grdDailyStaffNotes
+    End Function
+
+    ' The user logged in to this session; throws when no user is logged in (a system engineer).
+    Friend Shared Function GetCurrentUserName(ByVal access As Object) As Object
+        Dim userAccess As clAccess = DirectCast(access, clAccess)
+        Return userAccess.Users(userAccess.LoggedInUserIndex).Username
+    End Function
+
+    Friend Shared Sub ShowErrorMessage(ByVal ex As Exception)
+        MessageDialogs.MessageBoxCompat.ShowMessage(Nothing, ex.Message, MsgBoxStyle.Critical, Nothing)
+    End Sub
+
+    ' The text the portal stores in a user's IsSystemAdmin field when it is set, as the staff
+    ' record's IsEngineer test reads it.
+    Private Const pcBoolTrueString As String = "Yes"
 End Class
 End Namespace

@@ -60,7 +60,7 @@ Namespace WelroDex
             For ii = 0 To depts_dr.Rows.Count - 1
                 dept = depts_dr.Rows(ii)(StringTable.StringTable.GetMessageText(44968)).ToString()
                 kind = depts_dr.Rows(ii)(CStr(ResolveIndexedObject(44992))).ToString()
-                email = CStr(GetDbValue(DataUtils, depts_dr.Rows(ii)(CStr(ResolveIndexedObject(45014)))))
+                email = CStr(DataUtils.DBValue(depts_dr.Rows(ii)(CStr(ResolveIndexedObject(45014)))))
                 found = t.Select(CStr(ResolveIndexedObject(800674)) & DataUtils.Squote(DataUtils.EscapeSql(dept)))
                 If found.Length <> 0 Then
                     r = found(0)
@@ -86,7 +86,7 @@ Namespace WelroDex
             Catch ex As Exception
             End Try
 
-            LoadGridFromDataSource(DataUtils, Me, grdEmailNotifications, t, False)
+            DataUtils.LoadC1FromDataSource(Me, grdEmailNotifications, t, False)
             grdEmailNotifications.Cols(StringTable.StringTable.GetMessageText(800544)).Visible = SiteUsingLeave
             grdEmailNotifications.Cols(CStr(ResolveIndexedObject(800602))).Visible = EditAccess
             grdEmailNotifications.Cols(CStr(ResolveIndexedObject(528106))).Visible = False
@@ -145,7 +145,7 @@ Namespace WelroDex
                 End If
             Next
 
-            LoadGridFromDataSource(DataUtils, Me, grdDeptLimits, rs, True)
+            DataUtils.LoadC1FromDataSource(Me, grdDeptLimits, rs, True)
             CType(FetchDeptLimitsGrid(Me), C1FlexGridBase).Cols(StringTable.StringTable.GetMessageText(46634)).Visible = False
             ' The department column stays read-only because it identifies each limit row.
             grdDeptLimits.Cols(CStr(ResolveIndexedObject(44968))).AllowEditing = False

@@ -14,7 +14,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         Dim oUtils As Utils
 
         oUtils = New Utils
-        tb = CType(GetSportalTable(Replace(StringTable.StringTable.GetMessageText(801028), CStr(ResolveIndexedObject(44198)), modSportal.SiteCodeForSportal())), DataTable)
+        tb = CType(modSportal.Get_SportalTable(Replace(StringTable.StringTable.GetMessageText(801028), CStr(ResolveIndexedObject(44198)), modSportal.SiteCodeForSportal())), DataTable)
         If tb Is Nothing Then Return
         ' With no fixed columns, the loop below locks every column. Only the three columns named
         ' after it are opened again for editing.
@@ -45,7 +45,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         Dim iEnd As Integer
         Dim strRoles As List(Of String)
 
-        grp = _comodFiles.Groups.GetPayGroupAt(GetCurrentGroupIndex())
+        grp = _comodFiles.Groups.GetPayGroupAt(GetCurrentDateTime())
         strRoles = New List(Of String)
         iEnd = grp.Roles.Count - 1
         For i = 0 To iEnd

@@ -69,7 +69,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(ResolveIndexedObject(309414)), MsgBoxStyle.OkOnly, Nothing)
             ''
             SetInfoChanged(eWhatAcctivity.All, False)
-            InvokeShownHandler(Me)
+            CallShown()
         End If
         ' These resets run whether or not validation passed.
         Me.Cursor = Windows.Forms.Cursors.Default

@@ -23,7 +23,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         SQL1 &= StringTable.StringTable.GetMessageText(4832)
 
         Dim lAccrualSqlList As New SortedList(Of String, String)
-        Dim lAccrualSetup As DataTable = GetLeaveActionCodes()
+        Dim lAccrualSetup As DataTable = modSportal.Get_LeaveActionCodes()
         For Each lDataRow In lAccrualSetup.Rows
             ' Add throws if two setup rows share a key. The lookups below throw if an action names
             ' a key that is absent here.
@@ -58,7 +58,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
                                 If .Item(lActionRow, CStr(ResolveIndexedObject(26730))) = lCode AndAlso .GetData(lActionRow, StringTable.StringTable.GetMessageText(87932)) = lColName Then
                                     Dim lUnits1 As String = lAccrualSqlList(CStr(.Item(lActionRow, CStr(ResolveIndexedObject(799772)))))
                                     Dim lUnits2 As String = lAccrualSqlList(CStr(.GetData(lActionRow, CStr(ResolveIndexedObject(799826)))))
-                                    Dim lYesNo As String = ConvertBoolToYesNo(CBool(.GetData(lActionRow, CStr(ResolveIndexedObject(799696)))))
+                                    Dim lYesNo As String = modSportal_SharedClasses.BoolToYN(CBool(.GetData(lActionRow, CStr(ResolveIndexedObject(799696)))))
                                     Dim lLeadDays = .Item(lActionRow, CStr(ResolveIndexedObject(799732)))
                                     lSQL = lSQL.Replace(CStr(ResolveIndexedObject(804962)), lUnits1)
                                     lSQL = lSQL.Replace(CStr(ResolveIndexedObject(804992)), lUnits2)
@@ -122,7 +122,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
             Next
         End With
 
-        RunSportalSqlCommand(SQL)
+        modSportal.Run_SportalSqlCmd(SQL)
     End Sub
 
     ''' <summary>

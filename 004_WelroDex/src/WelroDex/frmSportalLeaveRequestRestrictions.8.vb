@@ -86,7 +86,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         ' Nothing is sent while server changes are disabled, and the grid is not reloaded either.
         If Cloud.Session.modSession.DisableChangesToDataOnServer Then Exit Sub
 
-        RunSportalSqlCommand(sql)
+        modSportal.Run_SportalSqlCmd(sql)
         ' Reloads so the grid matches the server after the command.
         LoadDates()
     End Sub

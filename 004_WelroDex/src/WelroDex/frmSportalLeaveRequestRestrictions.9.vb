@@ -29,7 +29,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
 
     Private Sub OnExclusionsRowColChanged(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grdCapExclusions.AfterEdit
         SetInfoChanged(eWhatAcctivity.LeaveVisibility, True)
-        AutoSizeGridColumns(grdCapExclusions)
+        RetroRoster.AutoSizeGridColumns(grdCapExclusions)
     End Sub
 
 
@@ -93,7 +93,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
     Private Function GetLimitPerDayCount() As Integer
         ' When the box is unchecked this returns the Integer default of 0.
         If Not chkLimitPerDay(False) Then Exit Function
-        Return ConvertDecimalToInt(GetNumericValue(GetUpdMaxPerDay(Me)))
+        Return CInt(GetNumericValue(GetUpdMaxPerDay(Me)))
     End Function
 
 
@@ -117,7 +117,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
 
     Private Sub PopulateApprovalActionsGrid(sender As Object, e As System.EventArgs)
         Dim iCol As Integer = -1
-        Dim sPayGroup As String = CStr(GetSelectedComboItem(GetCmbPayGroup(Me)))
+        Dim sPayGroup As String = CStr(CType(GetCmbPayGroup(Me), ComboBox).SelectedItem)
 
         ' The weekend button fills the column named by resource 799772; any other sender fills the
         ' column named by resource 799826.
@@ -132,7 +132,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         For r As Integer = 1 To LastRow
             ' A row is updated when its pay group matches the selected one. When the selection
             ' equals resource 791152, every row is updated.
-            If CompareObjectEqual(GetGridCellValue(FetchApprovalActionsGrid(Me), r, ResolveIndexedObject(441094)), sPayGroup, False) OrElse _
+            If Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(GetGridCellValue(FetchApprovalActionsGrid(Me), r, ResolveIndexedObject(441094)), sPayGroup, False) OrElse _
                sPayGroup = CStr(ResolveIndexedObject(791152)) Then
                 CType(FetchApprovalActionsGrid(Me), C1FlexGridBase).Item(r, iCol) = CType(GetCmbWeekendActions(Me), ComboBox).Text
             End If

@@ -210,5 +210,39 @@ Partial Public Class frmSportalLeaveRequestRestrictions
     Friend Shared Function GetGridRowCount(ByVal rows As Object) As Integer
         Return DirectCast(rows, C1.Win.C1FlexGrid.RowCollection).Count
     End Function
+
+    ' The exclusion grid's colours: orange marks clashes and changed rows not yet set, light green
+    ' active and new rows.
+    Friend Shared Function OrangeHighlight() As Drawing.Color
+        Return Drawing.Color.Orange
+    End Function
+
+    Friend Shared Function LightGreenHighlight() As Drawing.Color
+        Return Drawing.Color.LightGreen
+    End Function
+
+    Friend Shared Function FetchControlPanel(ByVal target As Object) As Panel
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).pnlDeptLimitsControlPanel
+    End Function
+
+    Friend Shared Function FetchShowOnCalendarCheck(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmSportalLeaveRequestRestrictions).chkShowOnCal
+    End Function
+
+    Friend Shared Function GetGridCurrentColumn(ByVal grid As Object) As Integer
+        Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).Col
+    End Function
+
+    Friend Shared Sub StartGridEditing(ByVal grid As Object)
+        DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).StartEditing()
+    End Sub
+
+    Friend Shared Function GetGridRow(ByVal rows As Object, ByVal index As Integer) As Object
+        Return DirectCast(rows, C1.Win.C1FlexGrid.RowCollection)(index)
+    End Function
+
+    Friend Shared Sub SetCellVisible(ByVal row As Object, ByVal visible As Boolean)
+        DirectCast(row, C1.Win.C1FlexGrid.RowCol).Visible = visible
+    End Sub
 End Class
 End Namespace

@@ -22,7 +22,7 @@ Partial Public Class frmStaffEdit_API
         If dteStart.Value <> "" Then StartDate = CDate(dteStart.Value)
         Dim StfLst As New StaffList
         StfLst.Items.Add(mStaffMemberToChange)
-        Prt.Sections.Add(AccrualReports.AccrualComparers.BuildEmployeeSection2(Me, StfLst.Items(0), StartDate, CDate(dteAccrueAsAt.Value), "", Site, mOrig.PayGroup, mOrig.Code, MemName, ""))
+        Prt.Sections.Add(AccrualReports.AccrualComparers.BuildEmployeeSection2(Me, StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(StfLst), StartDate, CDate(dteAccrueAsAt.Value), "", Site, mOrig.PayGroup, mOrig.Code, MemName, ""))
         If Prt.Sections(0) IsNot Nothing AndAlso Prt.Sections.Count > 0 Then
             Dim Title As String = "Staff Member Edit Log: " & Format(CDate(dteAccrueAsAt.Value), "d MMMM, yyyy")
             Dim Defaults As New CustomisedAward

@@ -200,7 +200,7 @@ Partial Public Class frmStaffEdit_API : Inherits System.Windows.Forms.Form
             SelectiveDisable(Me.grpGeneral, New Control() {Me.lblDisplayName, GetTxtDisplayName(Me), Me.EmailLabel, GetTxtEmail(Me), Me.txtMobile})
         End If
 
-        SelectiveDisable(Me.tabPayDetails, {GetUpdMinHrs(Me), GetUpdLimitHours(Me), Me.chkLimitHours, GetMinRosteredHoursCheck(Me), GetLimitHoursLabel(Me), GetMinRosteredHoursLabel(Me), Me.updLimitHours, Me.updMinHrs, GetDepartmentLabel(Me), Me.cboDepartment, Me.grdDepts, Me.lblWDL, GetWdlHoursLabel(Me), GetWdlUpDown(Me)})
+        SelectiveDisable(Me.tabPayDetails, New Control() {GetUpdMinHrs(Me), GetUpdLimitHours(Me), Me.chkLimitHours, GetMinRosteredHoursCheck(Me), GetLimitHoursLabel(Me), GetMinRosteredHoursLabel(Me), Me.updLimitHours, Me.updMinHrs, GetDepartmentLabel(Me), Me.cboDepartment, Me.grdDepts, Me.lblWDL, GetWdlHoursLabel(Me), GetWdlUpDown(Me)})
         SelectiveDisable(Me.tabAllow, Nothing)
         SelectiveDisable(Me.pnlWhereToShow, New Control() {Me.chkExcludeFromBudgets, GetHideOnClockListCheck(Me), Me.chkHideOnPrintedRoster, GetUsePasswordCheck(Me), GetChkMobile(Me), GetHideFromNonAdminCheckBox(Me)})
     End Sub

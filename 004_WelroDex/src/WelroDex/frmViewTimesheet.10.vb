@@ -76,9 +76,9 @@ Partial Public Class frmViewTimesheet
                 ' Day rows are 36 pixels apart starting at 40, so day 6 sits at 256. Shift and
                 ' paid widths stretch with the form width in the same way as the captions.
                 iTop = 40 + (iDay * 36)
-                Call SizeAndPlace(Me.mlblDay(iDay), 4, iTop, 86, 22)
-                Call SizeAndPlace(Me.mroShift(iDay), 100, iTop, 540 + Me.Width - 749, 22)
-                Call SizeAndPlace(Me.mlblPaid(iDay), 660 + Me.Width - 749, iTop, 40, 22)
+                Me.mlblDay(iDay).SetBounds(4, iTop, 86, 22)
+                Me.mroShift(iDay).SetBounds(100, iTop, 540 + Me.Width - 749, 22)
+                Me.mlblPaid(iDay).SetBounds(660 + Me.Width - 749, iTop, 40, 22)
             Next
             Tab.SelectedTab.Invalidate()
             Tab.SelectedTab.Update()

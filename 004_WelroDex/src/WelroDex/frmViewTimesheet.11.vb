@@ -63,7 +63,7 @@ Partial Public Class frmViewTimesheet
 
         submittedSaved.AllocateAllPaidShiftsToPayMinutes(Me, msSiteName, submitted.Staff,
                                                           sd, True, Nothing, Nothing,
-                                                          CType(GetEightWeekOrFourWeekBaseTimesheet(Me,
+                                                          CType(_comodMain.GetEightWeekOrFourWeekOr2WeekBaseTS(Me,
                                                                                                      False,
                                                                                                      msSiteName,
                                                                                                      Not _comodFiles.GarviDex.FortnightlyTimesheet,
@@ -192,11 +192,11 @@ Partial Public Class frmViewTimesheet
                 rowdetail = New clPrintData.RowDetail(20, modPrint.enumTextAlignment.MiddleCentre, 10, FontStyle.Regular)
                 rowdetail.Cells.AddText(_comodMain.StaffName(dtData.Staff, True, _comodFiles.LocOpts.ShowSurnameLast, staffGroup.Rows(ndx).StaffId, False, False, "", False), CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
 
-                ' The entry is cast to ColumnTotals, so BuildRowFromEntry must return that type.
-                rowdetailsaved = CType(BuildRowFromEntry(staffGroup.Rows(ndx)), ColumnTotals)
+                ' The row's differences are totalled per column name.
+                rowdetailsaved = staffGroup.Rows(ndx).BuildEntryTotals()
 
                 For c1 = 0 To v1.Count - 1
-                    pd = FindTimesheetIndex(rowdetailsaved, v1(c1))
+                    pd = rowdetailsaved.IndexOf(v1(c1))
                     ' A blank cell is still added for a missing or zero difference, so every row
                     ' keeps the same cell count as the heading.
                     If pd <> -1 Then

@@ -280,7 +280,7 @@ Partial Public Class frmViewTimesheet
 
                                 ' Names are added once per in-range week, in the order the dates
                                 ' came back.
-                                AddStaffNames(msubWeek)
+                                LoadStaffNames(msubWeek)
 
                                 If lvwNames.Items.Count > 0 Then
                                     ' The check is restored only when _checkedWeekIndex is at
@@ -412,7 +412,7 @@ Partial Public Class frmViewTimesheet
 
                     End If
 
-                    AddStaffNames(msubUse)
+                    LoadStaffNames(msubUse)
 
                     If lvwNames.Items.Count > 0 Then
                         If _checkedWeekIndex < lvwNames.Items.Count - 1 Then
@@ -515,7 +515,7 @@ Partial Public Class frmViewTimesheet
 
                 FillTimesheetGrid()
 
-                RefreshShiftsDisplay(Me, tbcUse.SelectedTab.Tag = BoxInt(235862))
+                RefreshShifts(tbcUse.SelectedTab.Tag = BoxInt(235862))
 
                 ' A size of 0, 0 removes the height and width limits set by the earlier steps.
                 Me.MaximumSize = New Size(0, 0)
@@ -528,7 +528,7 @@ Partial Public Class frmViewTimesheet
                     Me.SetBounds(CInt(_comodFiles.LocOpts.viewTimesheetPoint.X), CInt(_comodFiles.LocOpts.viewTimesheetPoint.Y), CInt(_comodFiles.LocOpts.viewTimesheetPoint.Width), CInt(_comodFiles.LocOpts.viewTimesheetPoint.Height))
                 End If
 
-                RunResizeControls(Me)
+                ResizeControls()
 
         End Select
 

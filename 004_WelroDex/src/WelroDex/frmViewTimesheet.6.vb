@@ -50,7 +50,7 @@ Partial Public Class frmViewTimesheet
 			staffCode = sheet.Rows(i).StaffCode
 			' A name is listed only when the row has minutes on a paid split or non-zero split
 			' column minutes and adjustments.
-			If (RowHasPaidSplit(sheet.Rows(i)) AndAlso GetRowTotalMinutes(sheet.Rows(i)) <> 0) OrElse sheet.Rows(i).GetSplitColumnMinutesAndAdjustments(sheet.Columns) <> 0 Then
+			If (clSubmitted.RowHasPaidSplit(sheet.Rows(i)) AndAlso sheet.Rows(i).TotalMinutesInclRoles <> 0) OrElse sheet.Rows(i).GetSplitColumnMinutesAndAdjustments(sheet.Columns) <> 0 Then
 				' Keyed by staff code, so a person with several rows is listed once.
 				If Not lvwNames.Items.ContainsKey(staffCode) Then
 					staffName = _comodMain.StaffName(mStaff, False, mbShowSurnameLast, staffCode, False, False, "", False)
@@ -218,7 +218,7 @@ Partial Public Class frmViewTimesheet
 
 		' Columns are hidden only at central, and a name not found in the pay group is shown.
 		If mbViewingAtCentral Then
-			columnIndex = GetPayGroupColumnIndex(mpayUse, columnName)
+			columnIndex = mpayUse.IndexOfColumn(columnName)
 			If columnIndex <> -1 Then
 				Return Not mpayUse.Columns(columnIndex).HideCentral
 			Else

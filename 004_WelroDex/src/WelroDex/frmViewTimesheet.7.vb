@@ -35,14 +35,14 @@ Partial Public Class frmViewTimesheet
         End If
         lastindex = Me.msubUse.Columns.Count - 1
         For j = 0 To lastindex
-            If IsColumnShown(Me.msubUse.Columns(j).Name) Then
+            If IsColumnVisible(Me.msubUse.Columns(j).Name) Then
                 cellIndex = r.Cells.Add(New DataGridViewTextBoxCell)
                 workFlexIndex = Me.msubUse.Columns.IndexOf(Me.msubUse.Columns(j))
                 If workFlexIndex = -1 Then
                     'no exists anymore
                     r.Cells(cellIndex).Value = ""
                 Else
-                    adjust = GetRowAdjustment(Me.msubUse.Rows(Me.miRowIndex), workFlexIndex)
+                    adjust = Me.msubUse.Rows(Me.miRowIndex).Adjustments(workFlexIndex)
                     If adjust = 0 Then
                         r.Cells(cellIndex).Value = ""
                     Else
@@ -122,7 +122,7 @@ Partial Public Class frmViewTimesheet
             colNo = 0
             lastindex = Me.msubUse.Columns.Count - 1
             For j = 0 To lastindex
-                If IsColumnShown(Me.msubUse.Columns(j).Name) Then
+                If IsColumnVisible(Me.msubUse.Columns(j).Name) Then
                     cellIndex = r.Cells.Add(New DataGridViewTextBoxCell)
                     tmpClock = 0
                     workFlexIndex = Me.msubUse.Columns.IndexOf(Me.msubUse.Columns(colNo))

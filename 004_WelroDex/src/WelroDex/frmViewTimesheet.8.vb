@@ -156,7 +156,7 @@ Namespace WelroDex
                         For iTime = 0 To iLastTime
                             ' Counts times earlier than the clock-off cutoff, since their number
                             ' decides which side each time label starts on.
-                            If IsTimeEarlier(clkWeek.Days(iDay).Entries(iEntry).ClockTimes(iTime).Time, _comodFiles.GarviDex.BusinessHours.ClockBeforeThisTimeIsClockOff) Then
+                            If clkWeek.Days(iDay).Entries(iEntry).ClockTimes(iTime).Time < _comodFiles.GarviDex.BusinessHours.ClockBeforeThisTimeIsClockOff Then
                                 iEarlyCount += 1
                             End If
                         Next
@@ -168,7 +168,7 @@ Namespace WelroDex
                         iLastClock = clkWeek.Days(iDay).Entries(iEntry).ClockTimes.Count - 1
                         For iClock = 0 To iLastClock
                             clkStaff = clkWeek.Days(iDay).Entries(iEntry).ClockTimes(iClock)
-                            dtLeft = Me.mroShift(iDay).Left + GetTimeXPosition(Me.mroShift(iDay), clkStaff.Time)
+                            dtLeft = Me.mroShift(iDay).Left + Me.mroShift(iDay).GetTimeX(clkStaff.Time)
 
                             ' Added is tested first, so an added time is drawn blue even when it
                             ' is also a clock in.

@@ -170,7 +170,7 @@ Partial Public Class frmViewTimesheet
               payGroupSite = mainSiteIndex
             End If
           End If
-          ReadPayGroups(_comodFiles.GarviDex.Sites(payGroupSite).PayGroupBatch)
+          _comodSerialise.CentralisedReadPayGroups(_comodFiles.GarviDex.Sites(payGroupSite).PayGroupBatch)
         End If
         ' IsFortnightly holds the site's ProcessWeekly value. The two-week tabs are used only when
         ' timesheets are fortnightly and this value is False.

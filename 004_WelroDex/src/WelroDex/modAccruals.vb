@@ -761,7 +761,7 @@ Skip:
 
                     acrUse.AddAdjustment(stfUse(staffMemberIndex).Code,
                                          rolnow.Accrue,
-                                         If(rolnow.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_VALUE),
+                                         If(rolnow.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_TO_VALUE),
                                          accAmount,
                                          tEndDate,
                                          profileDesc, False, Now, isDaily, isWeekly)
@@ -903,7 +903,7 @@ NextGroupRole:
                                 Dim strIsProfInDays As String = modAPIAccrualv2_0.GetDaysHoursWeeksText(grpUse.Accruals(I).Basis).Trim
 
                                 accrsThisStaff(accrOfRoleIndex).Adjustments.Add(New clAccruals.clAdjust(
-                                                If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_VALUE),
+                                                If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_TO_VALUE),
                                                 accAmount,
                                                 StartDate.AddDays(DayIndex),
                                                 strIsProfInDays,
@@ -1147,7 +1147,7 @@ NextGroupRole:
                             Dim strIsProfInDays As String = modAPIAccrualv2_0.GetDaysHoursWeeksText(grpUse.Accruals(I).Basis).Trim
 
                             accrsThisStaff(accrOfRoleIndex).Adjustments.Add(New clAccruals.clAdjust(
-                                            If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_VALUE),
+                                            If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_TO_VALUE),
                                             accAmount,
                                             StartDate.AddDays(DayIndex),
                                             strIsProfInDays,
@@ -1316,7 +1316,7 @@ NextGroupRole:
                             Dim strIsProfInDays As String = modAPIAccrualv2_0.GetDaysHoursWeeksText(grpUse.Accruals(iA).Basis).Trim
 
                             thisEntryAccruals(accEmpIndex).Adjustments.Add(New clAccruals.clAdjust(
-                                            If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_VALUE),
+                                            If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_TO_VALUE),
                                             accAmount,
                                             StartDate.AddDays(DayIndex),
                                             strIsProfInDays,
@@ -1450,7 +1450,7 @@ NextGroupRole:
                         Dim strIsProfInDays As String = modAPIAccrualv2_0.GetDaysHoursWeeksText(grpUse.Accruals(iA).Basis).Trim
 
                         thisEntryAccruals(accEmpIndex).Adjustments.Add(New clAccruals.clAdjust(
-                                        If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_VALUE),
+                                        If(roleUse.AccrueAdd, modEnums.enmAdjustType.ADD_VALUE, modEnums.enmAdjustType.SET_TO_VALUE),
                                         accAmount,
                                         StartDate.AddDays(DayIndex),
                                         strIsProfInDays,

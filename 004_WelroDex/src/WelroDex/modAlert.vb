@@ -527,6 +527,39 @@ Partial Public Module modAlert
 
     End Function
 
+    ''' <summary>
+    ''' Adds a qualification alert for the staff member (by index in the staff list) once the
+    ''' expiry falls inside the qualification's notice window, by the same rules as the alert
+    ''' object's staff alerts: "Expired" (with the days past on the staff-wide list, without them on
+    ''' the roster so one text groups the days) or "Expiry [n Days". The expiry date is the date
+    ''' listed.
+    ''' </summary>
+    Private Sub AlertQualificationExpiry(ByVal qualificationKey As String, ByVal expiryDate As Date, ByVal staffIndex As Integer, ByVal inRoster As Boolean)
+        Dim qualIndex As Integer = _comodFiles.Qualification.IndexOf(qualificationKey)
+        If qualIndex = -1 OrElse expiryDate = Nothing Then Exit Sub
+        Dim qualification = _comodFiles.Qualification(qualIndex)
+        If Not (qualification.RequiresRenewal OrElse qualification.ShowNotification) Then Exit Sub
 
+        Dim today As Date = Now.Date
+        If Not today.AddDays(qualification.NotificationDays) > expiryDate Then Exit Sub
+
+        Dim alertText As String
+        If today > expiryDate Then
+            Dim daysPast As Integer = today.Subtract(expiryDate.Date).Days
+            alertText = qualification.Name & " Expired" & If(inRoster, "", " [" & daysPast & " " & If(daysPast = 1, "Day", "Days") & "]")
+        Else
+            Dim daysLeft As Integer = expiryDate.Date.Subtract(today).Days
+            alertText = qualification.Name & " Expiry [" & daysLeft & " " & If(daysLeft = 1, "Day", "Days")
+        End If
+
+        Dim staffItem As ObsaTo.Core.StaffListItem = _comodFiles.StaffAPI.Items(staffIndex)
+        Dim staffName As String = StaffUtilsv2_0.modAPIStaffv2_0.StaffName(Cloud.Session.modSession.Username, _comodFiles.StaffAPI, True, _comodFiles.LocOpts.ShowSurnameLast, staffItem.Code, False, False, True, False, "", False, False)
+        Dim dateText As String = expiryDate.Date.ToString("ddd dd/MM/yyyy")
+        Dim alertIndex As Integer = AddAlert(staffItem.Code, staffName, enmAlertType.QUALIFICATION, dateText, alertText)
+        If alertIndex <> -1 Then
+            m_Alerts(alertIndex).StaffAlert = alertText
+            m_Alerts(alertIndex).RosterDates.Add(dateText)
+        End If
+    End Sub
 End Module
 End Namespace

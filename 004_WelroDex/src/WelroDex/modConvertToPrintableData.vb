@@ -607,5 +607,9 @@ Partial Public Module modConvertToPrintableData
         Return convert_Timesheet_element_to_printable(Department, Staff, Thedate, CorresspondingTimesheet, Index, RunningTotalWorkedHours, ShowStaffCode, Award, UseCasualLoadOnTS, DepartmentForDeptTS, ShowGrossWages, DisplayExclusiveFromHoursPaid,
                                                       ShowDoubleHoursInRosterGroup, DimSundaysTimesheets, DimPublicHolTimesheets, DimAnnualLeaveTimesheets, TotalWorkedHoursForRow, ColumnTotals, HoursPaidTotals, IncludingLeaveTotals, ShowTimesheet)
     End Function
+
+    Private Function WasTerminatedBefore(ByVal staffEntry As clStaff.Entry, ByVal beforeDate As Date) As Boolean
+        Return staffEntry.WasTerminatedBefore(beforeDate)
+    End Function
 End Module
 End Namespace

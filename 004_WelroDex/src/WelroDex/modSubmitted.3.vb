@@ -45,7 +45,7 @@ Partial Public Module modSubmitted
 
             ' This only applies where business hours span a full day or more and the pay group
             ' allows 24-hour shifts.
-            If BusinessHoursSpanAtLeast24Hours(startTime, endTime) AndAlso selGroup.Shifts24Hr Then
+            If GarviDexSettingsUtilsv2_0.modAPIGarviDexSettingsv2_0.BusinessHoursSpanAtLeast24Hours(startTime, endTime) AndAlso selGroup.Shifts24Hr Then
                 Dim row_I = dailyCov.Rows.IndexOf(subm.Rows(staffI).StaffCode)
                 If row_I <> -1 Then
                     For i = 0 To dailyCov.Rows(row_I).Days(iDay).PaidSplits.Count - 1

@@ -26,7 +26,7 @@ Partial Public Module modSubmitted
                 Dim BusinessHoursStart As New ObsaTo.Core.Time(GarviDex.BusinessHours.Span.StartTime.Hour, GarviDex.BusinessHours.Span.StartTime.Minute)
                 Dim BusinessHoursEnd As New ObsaTo.Core.Time(GarviDex.BusinessHours.Span.EndTime.Hour, GarviDex.BusinessHours.Span.EndTime.Minute)
                 'Call the correct method for creating shifts from split details
-                If BusinessHoursSpanAtLeast24Hours(BusinessHoursStart, BusinessHoursEnd) AndAlso grpUse.Shifts24Hr Then
+                If GarviDexSettingsUtilsv2_0.modAPIGarviDexSettingsv2_0.BusinessHoursSpanAtLeast24Hours(BusinessHoursStart, BusinessHoursEnd) AndAlso grpUse.Shifts24Hr Then
                     'Is this the first day in the timesheet
                     If d = 0 Then
                         ' The first day takes its previous-day splits from the last day of the

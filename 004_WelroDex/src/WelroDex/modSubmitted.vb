@@ -302,5 +302,17 @@ Partial Public Module modSubmitted
     Friend Function GetPath(ByVal paths As Object, ByVal firstKey As Object, ByVal secondKey As Object) As Object
         Return Global.CompilerShims.RosterHelpers.GetPath(paths, firstKey, secondKey)
     End Function
+
+    ''' <summary>Whether the day has public-holiday parts (its list of holiday periods is not empty).</summary>
+    Private Function HasPubHols(ByVal dayParts As List(Of clPeriod)) As Boolean
+        Return dayParts IsNot Nothing AndAlso dayParts.Count > 0
+    End Function
+
+    ''' <summary>The maker named in the program's messages, as set in the assembly information.</summary>
+    Private ReadOnly Property vbGlobalCompanyName As String
+        Get
+            Return My.Application.Info.CompanyName
+        End Get
+    End Property
 End Module
 End Namespace

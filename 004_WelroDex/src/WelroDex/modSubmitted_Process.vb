@@ -291,7 +291,7 @@ Partial Public Module modSubmitted
         ' Overtime hours are allocated only after all rule processing and the optional allowances.
         If staffGroup.OT.Use Then
             If staffGroup.OT.AdvancedAlloc.Use Then
-                AllocationOfOvertimeHoursType2a(periodInfo, payGroup, startDate, subUse, rowIndex, staffGroup.OT.AdvancedAlloc, lastTimesheet, roles, wrapSplit, payGroup.KeepWrapOnDayIndex, payGroup.KeepWrapOnPubHols, payGroup.UseMajorityDayForPenalties, payGroup.WhenThereIsNoMajorityUseNextDay, payGroup.MajorityNextDayOnDayIndex, shifts, dayPHParts, isWeekly, customisedAward)
+                ApplyAdvancedAllocRules(periodInfo, payGroup, startDate, subUse, rowIndex, staffGroup.OT.AdvancedAlloc, lastTimesheet, roles, wrapSplit, payGroup.KeepWrapOnDayIndex, payGroup.KeepWrapOnPubHols, payGroup.UseMajorityDayForPenalties, payGroup.WhenThereIsNoMajorityUseNextDay, payGroup.MajorityNextDayOnDayIndex, shifts, dayPHParts, isWeekly, customisedAward)
             Else
                 AllocationOfOvertimeHoursType1(payGroup, startDate, subUse, rowIndex, staffGroup, lastTimesheet, roles, wrapSplit, payGroup.KeepWrapOnDayIndex, payGroup.KeepWrapOnPubHols, payGroup.UseMajorityDayForPenalties, payGroup.WhenThereIsNoMajorityUseNextDay, payGroup.MajorityNextDayOnDayIndex, shifts, dayPHParts, isWeekly)
             End If

@@ -157,7 +157,7 @@ Partial Public Class ucChkcombo
         Set(ByVal value As Boolean)
 
             _showSelectAllValue = value
-            chkSelectAll.Visible = value
+            _chkToggleAll.Visible = value
 
         End Set
     End Property

@@ -12,7 +12,7 @@ Partial Public Class ucChkcombo
     DoHandler(False)
     _chkToggleAll.Checked = True
     DoHandler(True)
-    Dim cnt As Integer = CheckList.Items.Count() - 1
+    Dim cnt As Integer = _ChkListBox.Items.Count() - 1
 
     Dim i As Integer = 0
     While i <= cnt
@@ -29,10 +29,10 @@ Partial Public Class ucChkcombo
     DoHandler(False)
     _chkToggleAll.Checked = False
     DoHandler(True)
-    Dim utc As Integer = CheckList.Items.Count - 1
+    Dim utc As Integer = _ChkListBox.Items.Count - 1
     Dim i As Integer = 0
     While i <= utc
-      CheckList.SetItemChecked(i, False)
+      _ChkListBox.SetItemChecked(i, False)
       i += 1
     End While
     _isBulkUpdating = False
@@ -117,13 +117,13 @@ Partial Public Class ucChkcombo
 
     For index = 0 To Me.cb.Items.Count - 1
       Dim i As Object = Me.cb.Items(index)
-      If CheckList.CheckedItems.Contains(i) Then SetSelItems(i, index, True)
+      If _ChkListBox.CheckedItems.Contains(i) Then SetSelItems(i, index, True)
     Next
     setTextDisplay()
   End Sub
 
   Public Sub SelectAll()
-    Dim utc As Integer = CheckList.Items.Count() - 1
+    Dim utc As Integer = _ChkListBox.Items.Count() - 1
     For i = 0 To utc
       _ChkListBox.SetItemChecked(i, True)
     Next
@@ -157,7 +157,7 @@ GoOn:
       AnnounceSelChange()
     End If
 
-    ShowCnt(_checkedItems.Count, CheckList.Items.Count)
+    ShowCnt(_checkedItems.Count, _ChkListBox.Items.Count)
   End Sub
 #End Region
 
@@ -209,9 +209,9 @@ GoOn:
     ' state the item is about to take.
     Select Case e.NewValue = CheckState.Checked
       Case True
-        SetSelItems((CheckList.Items(e.Index)), e.Index, True, False)
+        SetSelItems((_ChkListBox.Items(e.Index)), e.Index, True, False)
       Case Else
-        SetSelItems(CheckList.Items(e.Index), e.Index, False, False)
+        SetSelItems(_ChkListBox.Items(e.Index), e.Index, False, False)
     End Select
 
     setTextDisplay()

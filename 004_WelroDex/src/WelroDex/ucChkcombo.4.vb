@@ -115,7 +115,7 @@ Partial Public Class ucChkcombo
         If Not GetIsInDesigner() Then
             SaveParentInfo()
             _ChkListBox.BorderStyle = BorderStyle.None
-            _lblItemTitle.Text = _displayText
+            _txtSelitemsDisplay.Text = _displayText
             BottomPanel.Height = _bottomPanelHeight
             BottomPanel.MaximumSize = New Size(0, _bottomPanelHeight)
             BottomPanel.MinimumSize = New Size(0, _bottomPanelHeight)

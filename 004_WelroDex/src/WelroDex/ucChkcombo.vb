@@ -36,5 +36,9 @@ Partial Public Class ucChkcombo
     Friend Shared Function GetResourceString(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
+
+    Private Function GetIsInDesigner() As Boolean
+        Return Me.DesignMode OrElse System.ComponentModel.LicenseManager.UsageMode = System.ComponentModel.LicenseUsageMode.Designtime
+    End Function
 End Class
 End Namespace

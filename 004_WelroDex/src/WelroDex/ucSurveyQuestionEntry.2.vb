@@ -38,7 +38,7 @@ Partial Public Class ucSurveyQuestionEntry
             chkMultipleSelection.Checked = ThisQuestion.QuestionType = Surveys.SurveyQuestion.QuestionTypes.MultipleChoice
         End If
 
-        lblQno.Text = CStr(LookupResource(614224)) & ThisQuestion.QuestionNumber
+        lblQno.Text = CStr(LookupResource(614224)) & ThisQuestion.Qno
 
         SetVisible()
 

@@ -18,10 +18,10 @@ Partial Public Class ucSurveyQuestionEntry
   ''' </summary>
   Public Sub TransferControls()
     If AppSettings.ControlHelpers.CaptureInProgress Then
-      Me.Size = nlPnlQuestion.Size
+      Me.Size = nlPnlQ.Size
 
       AppSettings.ControlHelpers.ReplaceControl(lblQno, nlLblQno)
-      AppSettings.ControlHelpers.ReplaceControl(txtQuestionText, nltxtQuestion)
+      AppSettings.ControlHelpers.ReplaceControl(txtQuestionText, nltxtQuestionText)
       AppSettings.ControlHelpers.ReplaceControl(pnlQtype, nlpnlQtype)
       AppSettings.ControlHelpers.ReplaceControl(rdFreeText, nlRDFreeText)
       AppSettings.ControlHelpers.ReplaceControl(rdMultipleOptions, nlrdMultipleOptions)
@@ -47,13 +47,13 @@ Partial Public Class ucSurveyQuestionEntry
       AppSettings.ControlHelpers.ReplaceControl(btnRemoveOption, nlbtnRemoveOption)
       AppSettings.ControlHelpers.ReplaceControl(btnDeleteThisQuestion, nlbtnDeletethisquestion)
 
-      pnlQuestion.Visible = False
+      pnlQ.Visible = False
       nlPnlQ.Dock = DockStyle.Fill
     Else
-      Me.Size = pnlQuestion.Size
-      nlPnlQuestion.Visible = False
+      Me.Size = pnlQ.Size
+      nlPnlQ.Visible = False
       pnlQ.Dock = DockStyle.Fill
-      Me.Size = pnlQuestion.Size
+      Me.Size = pnlQ.Size
     End If
   End Sub
 

@@ -88,5 +88,7 @@ Public Class uctDate
         Return DateText
     End Function
 
+    ' Dates are shown in the current culture's short form, the form CDate reads back.
+    Private Const cDateFormat As String = "d"
 End Class
 End Namespace

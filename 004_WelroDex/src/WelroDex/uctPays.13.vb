@@ -310,8 +310,8 @@ Partial Friend Class uctPays
 
           mlblShiftHours(i).ForeColor = If(_comodMain.UseRebrandDarkMode(), Color.White, Color.Black)
 
-          If Settings.Brand.mbIsActive Then
-            fFore = Settings.Brand.Colours.NewLookAltBackColor
+          If modRebrand.ENABLE_REBRAND Then
+            fFore = NewLook.Colours.modNewLookColours.ALT_ROW
           Else
             fFore = Color.FromArgb(Colours.Standard.NewLookAltBackColor)
           End If

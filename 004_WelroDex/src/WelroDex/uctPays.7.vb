@@ -50,7 +50,7 @@ Partial Class uctPays
 
         _comodSerialise.ReadSubmittedOrTimesheet(Nothing, Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, ltsTimesheet, lsubSubmitted, True, True, lblnIsSubmitted, False)
 
-        lcawAward = TimesheetUtilsv2_0.modAPITimesheetv2_0.GetCustomisedAward(ltsTimesheet, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
+        lcawAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(ltsTimesheet, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
 
         lsubSubmitted = TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(App.RosterHelpers.RosterDate, ltsTimesheet, False, Nothing)
 

@@ -1,4 +1,3 @@
-Imports WelroDex.CoreLookups
 Imports ObsaTo.Core
 Imports ObsaTo.BridaToDAL
 

@@ -1,4 +1,3 @@
-Imports WelroDex.CoreLookups
 Imports C1.Win.C1Schedule
 Imports System.ServiceModel
 Imports System.Security.Authentication

@@ -1,6 +1,5 @@
 Option Explicit On
 Option Strict On
-Imports WelroDex.CoreLookups
 
 Namespace WelroDex
 Partial Friend Class uctRosterAPIv2_0

@@ -1,7 +1,7 @@
 Namespace WelroDex
 <System.ComponentModel.DefaultEvent("SelectedIndexChanged")> _
 <System.ComponentModel.Designer(GetType(Global.SnapLineDesign2.SnapLineDesigner))> _
-<System.Reflection.DefaultMember("SelectedIndex")> _
+<System.Reflection.DefaultMember("Item")> _
 Public Class uctSortedCombo
 
 #Region " Control Methods "

@@ -17,7 +17,7 @@ Namespace Availability.Dialogs
             Dim page As C1DockingTabPage
             Dim shownPages As List(Of C1DockingTabPage)
 
-            ControlHelpers.ControlHelper.BeginUpdate(_tbDays)
+            AppSettings.ControlHelpers.ControlHelper.BeginUpdate(_tbDays)
             ' Tab events stay off while pages are cleared, added and selected, so their handlers
             ' never see a half-built tab set.
             SetTabEventsEnabled(False)
@@ -121,7 +121,7 @@ Namespace Availability.Dialogs
             For theIndex As Integer = 0 To 13
                 _tbDays.TabPages(theIndex).TabIndex = theIndex
             Next
-            ControlHelpers.ControlHelper.EndUpdate(_tbDays)
+            AppSettings.ControlHelpers.ControlHelper.EndUpdate(_tbDays)
             _tbDays.SelectedIndex = 0
             ShowAvailability(_tbDays.SelectedTab)
             ' The panel is hidden while it moves to the selected page, then docked and shown

@@ -276,11 +276,11 @@ Namespace Availability.Dialogs
         End Function
 
         Friend Shared Sub ResetControlLayout(control As Object)
-            Global.ControlHelpers.ControlHelper.ResetLayout(CType(control, Control))
+            Global.AppSettings.ControlHelpers.ControlHelper.ResetLayout(CType(control, Control))
         End Sub
 
         Friend Shared Sub RefreshControlBindings(control As Object)
-            Global.ControlHelpers.ControlHelper.RefreshBindings(CType(control, Control))
+            Global.AppSettings.ControlHelpers.ControlHelper.RefreshBindings(CType(control, Control))
         End Sub
 
         ''' <summary>
@@ -357,7 +357,7 @@ Namespace Availability.Dialogs
         End Sub
 
         Friend Shared Function CountPagedControls(collection As Object) As Integer
-            Return CType(collection, PagedControlsCollectionBase).Count
+            Return CType(collection, System.Collections.ICollection).Count
         End Function
 
         Friend Shared Function GetPageCaptionText(page As Object) As Object

@@ -140,7 +140,7 @@ Partial Public Module modAPIPayGroupv2_0
             Next
 
             For i As Integer = 0 To .Groups.Count - 1
-                ret.Groups.Add(ConvertFromOldGroup(.Groups(i)))
+                ret.Groups.Add(ConvertFromOldGroupFormat(.Groups(i)))
             Next
 
             ' The log book column is copied even when Set is False, so Value may hold a column

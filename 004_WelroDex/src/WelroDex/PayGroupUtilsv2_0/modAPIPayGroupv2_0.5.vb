@@ -108,10 +108,10 @@ Partial Public Module modAPIPayGroupv2_0
                 For i As Integer = 0 To .Rules.Count - 1
                     ' CType throws InvalidCastException if the converted rule is not a Rule. The
                     ' rule order is kept.
-                    g.OT.Advanced.Rules.Add(CType(ConvertFromOldRule2(.Rules.Item(i)), Rule))
+                    g.OT.Advanced.Rules.Add(CType(ConvertFromOldRule(.Rules.Item(i)), Rule))
                 Next
                 For i As Integer = 0 To .PHRules.Count - 1
-                    g.OT.Advanced.PHRules.Add(CType(ConvertFromOldRule2(.PHRules.Item(i)), Rule))
+                    g.OT.Advanced.PHRules.Add(CType(ConvertFromOldRule(.PHRules.Item(i)), Rule))
                 Next
             End With
 
@@ -244,10 +244,10 @@ Partial Public Module modAPIPayGroupv2_0
 
             '--- Rules ---
             For i As Integer = 0 To .PHRules.Count - 1
-                g.PHRules.Add(CType(ConvertFromOldRule2(.PHRules(i)), Rule))
+                g.PHRules.Add(CType(ConvertFromOldRule(.PHRules(i)), Rule))
             Next
             For i As Integer = 0 To .Rules.Count - 1
-                g.Rules.Add(CType(ConvertFromOldRule2(.Rules(i)), Rule))
+                g.Rules.Add(CType(ConvertFromOldRule(.Rules(i)), Rule))
             Next
 
         End With

@@ -74,7 +74,7 @@ Namespace WelroDex.PayGroupUtilsv2_0
                 .EightWkOTStart = newVal.EightWkOTStart
 
                 For intCount = 0 To newVal.Groups.Count - 1
-                    .Groups.Add(MakeDuplicate(newVal.Groups(intCount)))
+                    .Groups.Add(ConvertToOldGroupFormat(newVal.Groups(intCount)))
                 Next
 
                 .KeepWrapOnDayIndex = newVal.KeepWrapOnDayIndex

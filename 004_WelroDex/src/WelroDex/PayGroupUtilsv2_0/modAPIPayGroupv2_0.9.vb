@@ -368,7 +368,7 @@ Namespace WelroDex.PayGroupUtilsv2_0
             Task.SiteName = SiteName
             Task.CoreApi = BridaToAPIv2_0
 
-            Dim Response As PayGroupResult = _comodLockForm.DoProcess(Form, AddressOf ProcessUpdateA, Task, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
+            Dim Response As PayGroupResult = _comodLockForm.DoProcess(Form, AddressOf FetchPayGroups, Task, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             ' A Nothing response returns False without a message and leaves outPayGroups as it
             ' was.
             If Response Is Nothing Then Return False

@@ -15,12 +15,12 @@ Partial Public Module modAPIPayGroupv2_0
         Dim WLRet As New PayGroupResult
         ' HasError holds the API call's result, so callers should check it before reading
         ' PayGroup.
-        WLRet.HasError = Request.CoreApi.GetPayGroups(Request.AuthToken, WLRet.PayGroup, WLRet.ErrorMessage)
+        WLRet.HasError = Request.CoreApi.GetPayGroups(Request.SiteName, WLRet.PayGroup, WLRet.ErrorMessage)
         Return WLRet
     End Function
     Private Function FetchPayGroupBatches(UpdatePercentage As _comodLockForm.delUpdatePercentage, Request As PayGroupResult) As PayGroupResult
         Dim WLRet As New PayGroupResult
-        WLRet.HasError = Request.CoreApi.GetPayGroupBatches(Request.AuthToken, WLRet.PayGroups, WLRet.BatchNames, _
+        WLRet.HasError = Request.CoreApi.GetPayGroupBatches(Request.SiteName, WLRet.PayGroups, WLRet.BatchNames, _
                                                              WLRet.ErrorMessage)
         Return WLRet
     End Function

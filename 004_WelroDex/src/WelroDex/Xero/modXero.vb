@@ -314,8 +314,16 @@ Partial Public Module modXero
         Return Global.App.RosterHelpers.GetCurrentTime()
     End Function
 
-    Friend Function GetInstance() As frmImportAccruals
-        Return Global.WelroDex.frmImportAccruals.GetInstance()
+    ''' <summary>
+    ''' The client certificate the Xero calls are signed with, or Nothing when its text cannot be
+    ''' decoded into a certificate.
+    ''' </summary>
+    Friend Function GetInstance() As X509Certificate2
+        Try
+            Return LoadCertificate()
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
     Friend Function ToStringValue(ByVal text As Object) As Object

@@ -42,3 +42,12 @@ Partial Public Module modXero
 
 End Module
 End Namespace
+
+Namespace WelroDex.XeroJSON
+    Partial Public Module modXero
+        ''' <summary>Asks for a new Xero token before a retry; False when none was given.</summary>
+        Private Function IsFormActive(ByVal form As Form) As Boolean
+            Return PromptForXeroToken(form)
+        End Function
+    End Module
+End Namespace

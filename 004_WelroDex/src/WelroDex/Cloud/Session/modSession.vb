@@ -22,6 +22,8 @@ Namespace WelroDex.Cloud.Session
             Submitted = OK
             ' App.RosterHelpers.LoadRosterDatesIntoList passes this name for the same call.
             [Default] = OK
+            ' RosterPrinting3.PrintReports passes this name for the same call.
+            ROSTER = OK
         End Enum
 
         Public Username As String
