@@ -84,7 +84,7 @@ Partial Module AccrualComparers
             Dim wageTimesheet As ObsaTo.Core.Timesheet = Nothing
             ' A failed read at any site returns False at once, and the items already built for
             ' earlier sites are dropped.
-            If Not CentralisedReadTimesheet(f _
+            If Not _comodSerialise.CentralisedReadTimesheet(f _
                  , False _
                  , False _
                  , site.SiteName _

@@ -43,7 +43,7 @@ Partial Class StaffListForm
             ' Only a payroll bureau picks a store from the combo; other locations always act on
             ' the session user.
             If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
-                store = CType(cbStore.SelectedItem, StoreItem)
+                store = CType(cboStore.SelectedKey, StoreItem)
             Else
                 store = Nothing
             End If

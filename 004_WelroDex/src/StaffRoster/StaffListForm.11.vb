@@ -29,6 +29,55 @@ Partial Class StaffListForm
             Value = NewValue
             Caption = NewCaption
         End Sub
+
+        ' The store is known by its site user name (Value); Caption holds the main site whose
+        ' payroll it feeds, when it has one.
+
+        ''' <summary>The store's site user name.</summary>
+        Public ReadOnly Property Username As String
+            Get
+                Return Value
+            End Get
+        End Property
+
+        ''' <summary>The store's site code, its site user name.</summary>
+        Public ReadOnly Property Storecode As String
+            Get
+                Return Value
+            End Get
+        End Property
+
+        Public ReadOnly Property Code As String
+            Get
+                Return Value
+            End Get
+        End Property
+
+        Public ReadOnly Property m6624yX2dNw As String
+            Get
+                Return Value
+            End Get
+        End Property
+
+        ''' <summary>The main site whose payroll the store feeds, or "" for its own.</summary>
+        Public ReadOnly Property Source As String
+            Get
+                Return Caption
+            End Get
+        End Property
+
+        Public Function GetUsername() As String
+            Return Value
+        End Function
+
+        Public Function GetSiteCode() As String
+            Return Value
+        End Function
+
+        ''' <summary>The key the store's staff files are kept under: its site user name.</summary>
+        Public Function GetStoreKey() As String
+            Return Value
+        End Function
     End Class
 
 #Region "STAFF ROSTER: REPEATED"

@@ -24,7 +24,8 @@ Partial Class StaffListForm
     Protected WithEvents cboStore As WelroDex.uctSortedCombo
     Protected WithEvents colCode As System.Windows.Forms.ColumnHeader
     Protected WithEvents btnExport As System.Windows.Forms.Button
-    Protected WithEvents fbdMain As System.Windows.Forms.FolderBrowserDialog
+    Protected WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Protected WithEvents colInfo As System.Windows.Forms.ColumnHeader
     Protected WithEvents pnlOnboard As System.Windows.Forms.Panel
     Protected WithEvents lblFilterOnboardingStaff As System.Windows.Forms.Label
 End Class

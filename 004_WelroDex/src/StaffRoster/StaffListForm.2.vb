@@ -91,7 +91,7 @@ Partial Friend Class StaffListForm
             ' If restoring the last selected store throws or matches nothing, the first store is
             ' selected instead.
             Try
-                cboStore.SelectedItem = _comodFiles.LocOpts.Control.LastSelectedStore
+                cboStore.SelectByDisplayString(_comodFiles.LocOpts.Control.LastSelectedStore)
 
             Catch ex As Exception
                 cboStore.SelectFirstItem(False)

@@ -7,7 +7,7 @@ Partial Friend Class StaffListForm
 
     Private Function CanViewFinancials() As Boolean
 
-        If _comodFiles.Access = enumUserPerm.SEE_FINANCIALS Then
+        If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
 
             Return False
 
@@ -63,7 +63,7 @@ Partial Friend Class StaffListForm
         thisStaff = Staff
 
         ' The staff code in Tag identifies the row later.
-        Line.Tag = thisStaff.StaffCode
+        Line.Tag = thisStaff.Code
 
         ' Pad the row so every column index used below exists; setting the text of a missing
         ' sub-item would throw.
@@ -82,7 +82,7 @@ Partial Friend Class StaffListForm
         ' LastDept is -1, the loop never runs and the site stays empty.
         If lvwStaff.Columns(SiteColumn).Text <> StringTable.StringTable.GetMessageText(17910) Then
 
-            Departments = RosterRules2.StaffRosterHelpers.GetStaffDepartments(GetUsernameForStore(), Staff.StaffCode)
+            Departments = RosterRules2.StaffRosterHelpers.GetStaffDepartments(GetUsernameForStore(), Staff.Code)
 
             If Departments.Count > 0 Then
                 SiteName = Departments(0)
@@ -157,9 +157,9 @@ Partial Friend Class StaffListForm
 
         Line.SubItems(EffectiveDateColumn).Text = AMount
 
-        If _comodFiles.Access = enumUserPerm.SEE_FINANCIALS Then
+        If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
 
-            If _comodFiles.Access = enumUserPerm.SEE_ADMIN_FINANCIALS Then
+            If _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
 
                 Line.SubItems(PayLevelColumn).Text = thisStaff.PayLevel
                 Line.SubItems(HourlyRateColumn).Text = Format(HourlyRate, GetStringResource(4932))
@@ -186,7 +186,7 @@ Partial Friend Class StaffListForm
             ' capture with terminated staff shown.
             If AppSettings.ControlHelpers.CaptureInProgress Then
 
-                If chkShowTerminated.Checked Then
+                If chkShowTerm.Checked Then
                     Line.SubItems(TerminationDateColumn).Text = Format(thisStaff.TerminationDate.Value, GetStringResource(131112))
                 End If
 
@@ -205,7 +205,7 @@ Partial Friend Class StaffListForm
         If _comodFiles.GarviDex.CentralisedPayrollBureau Then
 
             If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
-                Return CType(cboStore.SelectedItem, StoreItem).Storecode
+                Return CType(cboStore.SelectedKey, StoreItem).Storecode
             End If
 
         End If

@@ -76,7 +76,7 @@ Partial Class StaffListForm
             ' Only the bureau chooses a store from the combo. Other sites fall back to the session
             ' username for both store and database.
             If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
-                storeCode = CType(cboStore.SelectedStoreCodeObj, StoreItem)
+                storeCode = CType(cboStore.SelectedKey, StoreItem)
             Else
                 storeCode = Nothing
             End If

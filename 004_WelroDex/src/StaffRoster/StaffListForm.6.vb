@@ -24,7 +24,7 @@ Partial Friend Class StaffListForm
 
             ' The store in the combo is only used on a payroll bureau. Otherwise the session
             ' username is used as both the username and the store key.
-            Dim lclsStore As StoreItem = If(_comodFiles.GarviDex.ThisLocationIsPayrollBureau, CType(cboStore.SelectedItem, StoreItem), Nothing)
+            Dim lclsStore As StoreItem = If(_comodFiles.GarviDex.ThisLocationIsPayrollBureau, CType(cboStore.SelectedKey, StoreItem), Nothing)
 
             Dim lsUsername As String = If(lclsStore Is Nothing, modSession.Username, lclsStore.Username)
             Dim lsStoreKey As String = If(lclsStore Is Nothing, lsUsername, lclsStore.GetStoreKey())
@@ -100,7 +100,7 @@ Partial Friend Class StaffListForm
 
     Private Sub HandleLoad(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The department form only opens when the staff read succeeds.
-        If _comodSerialise.ReadStaffAPI2_0(Me, DirectCast(cboStore.SelectedItem, StoreItem).GetStoreKey(), GetUsernameForStore(), ActiveStaff, AllStaff, False) Then
+        If _comodSerialise.ReadStaffAPI2_0(Me, DirectCast(cboStore.SelectedKey, StoreItem).GetStoreKey(), GetUsernameForStore(), ActiveStaff, AllStaff, False) Then
             Dim lfrmDepts As New ExternalHosting.DepartmentRosterForm(Me)
             lfrmDepts.ShowDialog(Me)
         End If
@@ -157,7 +157,7 @@ Partial Friend Class StaffListForm
             slEmp = Nothing
         Next
 
-        Dim slStoreKey As String = CType(cboStore.SelectedItem, StoreItem).GetStoreKey()
+        Dim slStoreKey As String = CType(cboStore.SelectedKey, StoreItem).GetStoreKey()
         Dim slSite As String = GetUsernameForStore()
 
         ' Changes are saved before the department fix and the site filtering below.

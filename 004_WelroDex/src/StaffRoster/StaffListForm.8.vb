@@ -47,8 +47,8 @@ Partial Friend Class StaffListForm
         hdrHead.Cells.AddText("Pay Group", WelroDex.modPrint.enumTextAlignment.MiddleLeft, WelroDex.clPrintData.enumBorders.BOTTOM)
         ' This flag adds both the header cell and each row's rate cell, keeping row cells aligned
         ' with the headings.
-        booShowFinancials = WelroDex._comodFiles.Access.HasAccess(WelroDex.enumUserPerm.SEE_FINANCIALS)
-        If WelroDex._comodFiles.Access.HasAccess(WelroDex.enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+        booShowFinancials = WelroDex._comodFiles.Access.Allowed(WelroDex.enumUserPerm.SEE_FINANCIALS)
+        If WelroDex._comodFiles.Access.Allowed(WelroDex.enumUserPerm.SEE_ADMIN_FINANCIALS) Then
             'used to show rates from admin program
         End If
         If booShowFinancials Then

@@ -23,7 +23,7 @@ Partial Friend Class StaffListForm
         Dim bHideFromNonAdmin As Boolean 'hide from non admin users
 
         ' Nothing is written if no folder is chosen.
-        If fbdExport.ShowDialog(Me) <> DialogResult.OK Then Return
+        If FolderBrowserDialog1.ShowDialog(Me) <> DialogResult.OK Then Return
 
         bIncludeFlag = False
         iRes = MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Delete staff completely?  Select [NO] to just remove from the select staff list.", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.DefaultButton2, Nothing)
@@ -39,7 +39,7 @@ Partial Friend Class StaffListForm
         iLast = Me.lvwStaff.Items.Count - 1
         For i = 0 To iLast
             ' Items whose code is not in AllStaff (index -1) are skipped and get no line.
-            iIndexInStaffList = AllStaff.FindIndexUsingStaffCode(CStr(Me.lvwStaff.Items(i).Tag), True)
+            iIndexInStaffList = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(AllStaff, CStr(Me.lvwStaff.Items(i).Tag), True)
             If iIndexInStaffList <> -1 Then
                 ' Reset for each staff member so one row's rate cannot carry into the next.
                 sHourlyRate = ""
@@ -61,8 +61,8 @@ Partial Friend Class StaffListForm
 
         ' Append is False, so an existing file is replaced. ASCII encoding writes characters
         ' outside ASCII as '?'.
-        My.Computer.FileSystem.WriteAllText(fbdExport.SelectedPath & "DeletedStaffCodes.txt", sNames, False, System.Text.Encoding.ASCII)
-        MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Error WjJdPp3 - Could not log deleted staff code to file " & fbdExport.SelectedPath & "DeletedStaffCodes.txt", MsgBoxStyle.OkOnly, Nothing)
+        My.Computer.FileSystem.WriteAllText(FolderBrowserDialog1.SelectedPath & "DeletedStaffCodes.txt", sNames, False, System.Text.Encoding.ASCII)
+        MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Error WjJdPp3 - Could not log deleted staff code to file " & FolderBrowserDialog1.SelectedPath & "DeletedStaffCodes.txt", MsgBoxStyle.OkOnly, Nothing)
     End Sub
 
     Private Sub CloseThisForm(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -136,7 +136,7 @@ Partial Friend Class StaffListForm
         iLast = Me.lvwStaff.CheckedItems.Count - 1
         For i = 0 To iLast
             sStaffCode = CStr(lvwStaff.CheckedItems(i).Tag)
-            iIndexInStaffList = AllStaff.FindIndexUsingStaffCode(sStaffCode, True)
+            iIndexInStaffList = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(AllStaff, sStaffCode, True)
             If iIndexInStaffList <> -1 Then
                 Dim oStaff As New clStaff()
                 sFlareErr = ""
@@ -220,7 +220,7 @@ Partial Friend Class StaffListForm
             EffectiveDateColumn = 7
             HourlyRateColumn = 8
             TerminationDateColumn = 9
-            bOnboard.Visible = True
+            btnOnboard.Visible = True
             PopulateStaffList("", "", True)
         Else
             Me.lvwStaff.CheckBoxes = False
@@ -231,7 +231,7 @@ Partial Friend Class StaffListForm
             EffectiveDateColumn = 6
             HourlyRateColumn = 7
             TerminationDateColumn = 8
-            bOnboard.Visible = False
+            btnOnboard.Visible = False
             ' Only the option at index 2 passes True.
             PopulateStaffList("", "", cbOnboard.SelectedIndex = 2)
         End If

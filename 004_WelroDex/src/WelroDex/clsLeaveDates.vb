@@ -79,6 +79,19 @@ Public Class clsLeaveDates
             str &= ", Total = " & getMinutes
             Return str
         End Function
+        ''' <summary>
+        ''' The day's leave as the attributes of an XML element, such as
+        ''' StaffCode="1234" Date="2024-01-31" ReqId="5" Minutes="480", for the enquiry view.
+        ''' </summary>
+        Public Function toXML() As String
+            Dim esc As Func(Of String, String) = Function(s) System.Security.SecurityElement.Escape(If(s, ""))
+            Dim str As String = "StaffCode=""" & esc(getStaffCode) & """" & _
+                                " Date=""" & getDateOfLeave.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & """" & _
+                                " ReqId=""" & ReqId.ToString(Globalization.CultureInfo.InvariantCulture) & """" & _
+                                " Minutes=""" & getMinutes.ToString(Globalization.CultureInfo.InvariantCulture) & """"
+            If DeleteThisDate Then str &= " Deleted=""True"""
+            Return str
+        End Function
     End Class
     Sub New()
     End Sub

@@ -100,7 +100,7 @@ Partial Public Class frmAddSite
 
             ' On failure the dialog stays open and nothing more is shown here, unlike edit mode
             ' below.
-            If StartupHelpers.StartupTasks.ConnectToSite(Me, cboServer.Text & "_", _zenrazoFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
+            If StartupHelpers.StartupTasks.ConnectToSite(Me, cboServer.Text & "_", _comodFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
                 StartupHelpers.StartupTasks.ShowNoMainSite(Me, True, False)
                 retSite = New clAccess.Site
                 retSite.Name = site
@@ -113,7 +113,7 @@ Partial Public Class frmAddSite
 
         Else
 
-            If Not StartupHelpers.StartupTasks.ConnectToSite(Me, cboServer.Text & "_", _zenrazoFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
+            If Not StartupHelpers.StartupTasks.ConnectToSite(Me, cboServer.Text & "_", _comodFiles.Paths(cboServer.Text & "_", GetUsername()), GetUsername(), GetInstallCode(), True) Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Cannot create this site - the path already exists. Try giving it a different name.", MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             End If
@@ -200,7 +200,7 @@ Partial Public Class frmAddSite
         End If
 
         ' Reached only in edit mode, since add mode exits above.
-        If Not _zenrazoFiles.Access.IsSystemEngineer Then
+        If Not _comodFiles.Access.IsSystemEngineer Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Only system engineers can create sites.", MsgBoxStyle.OkOnly, Nothing)
             Me.retCancelled = True
             Me.Close()

@@ -23,7 +23,7 @@ Public Class frmAdmin
         Button1.Visible = Access.LoggedInAsSystemEngineer()
         ButRefreshSportal.Visible = SitePortalIsLive(SiteCodeForSportal())
         Button3.Visible = Access.LoggedInAsSystemEngineer()
-        btnReviewPortalLeaveEmails.Visible = SiteUsingPortal(Username)
+        btnReviewPortalLeaveEmails.Visible = SiteUsingPortal(modSession.Username)
     End Sub
 
     Private Sub ButRefreshSportal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButRefreshSportal.Click
@@ -81,7 +81,7 @@ Public Class frmAdmin
             ' A fresh list each pass keeps one period's staff out of the next.
             ss = Nothing
             StaffL = New ObsaTo.Core.StaffList
-            ReadStaff(Me, gbUsingSiteLevelDepartments, False, Username, RosterHelpers.CurrentStaff, Nothing, StaffL, False, False, False, True, False, False, True, ss, False)
+            ReadStaff(Me, gbUsingSiteLevelDepartments, False, modSession.Username, RosterHelpers.CurrentStaff, Nothing, StaffL, False, False, False, True, False, False, True, ss, False)
 
             ' The read and write below use this shared staff list. After the loop it holds the
             ' last period's staff.
@@ -89,8 +89,8 @@ Public Class frmAdmin
 
             FNgp = New clSubmitted
             ' Only periods whose submitted data was read are written back.
-            If ReadSubmitted(Nothing, Username, dt, RosterHelpers.CurrentStaff, Nothing, Nothing, FNgp, True, False, True) Then
-                WriteSubmitted(Nothing, Username, dt, RosterHelpers.CurrentStaff, FNgp, False, Nothing, Nothing, True, True, True)
+            If ReadSubmitted(Nothing, modSession.Username, dt, RosterHelpers.CurrentStaff, Nothing, Nothing, FNgp, True, False, True) Then
+                WriteSubmitted(Nothing, modSession.Username, dt, RosterHelpers.CurrentStaff, FNgp, False, Nothing, Nothing, True, True, True)
             End If
         Next
 

@@ -105,7 +105,7 @@ Public Class frmAdminClockEdit
                 ' Excludes terminated staff, the signed-in user's own entry, and staff the parent
                 ' form reports as already clocked.
                 If Not App.RosterHelpers.CurrentStaff(intStaff).IsTerminated Then
-                    If Not RosterRules2.StaffRosterHelpers.IsUserOnStaffEntry(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(intStaff)) Then
+                    If Not RosterRules2.StaffRosterHelpers.IsHiddenOnClockList(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(intStaff)) Then
                         If Not frmAdminClock.ExtAlreadyClocked(App.RosterHelpers.CurrentStaff(intStaff).Code) Then
                             strName = App.RosterHelpers.CurrentStaff(intStaff).FullName(Not _comodFiles.LocOpts.ShowSurnameLast, False, False, False)
                             ' A "*" before the name marks staff terminated before the clocking

@@ -80,7 +80,7 @@ Partial Public Class frmAdminPrintClock
 
 		End If
 
-		Dim sd As New clPrintData.SectionDetail(IIf(chkAdjustStart.Checked, "(Start times are adjusted to nearest 15 mins) ", "") & "Clock Times of " & Staff(s).FullName(Not LocOpts.ShowSurnameLast) & subtitle, 20, 15, 100, False)
+		Dim sd As New clPrintData.SectionDetail(IIf(chkAdjustStart.Checked, "(Start times are adjusted to nearest 15 mins) ", "") & "Clock Times of " & Staff(s).FullName(Not LocOpts.ShowSurnameLast, False) & subtitle, 20, 15, 100, False)
 
 		If Not mIn.Count > 0 Then
 			Exit Sub
@@ -217,7 +217,7 @@ Partial Public Class frmAdminPrintClock
 
 		' The first two columns are Date and Total Hours. The rest alternate, starting with Clock
 		' In.
-		For i As Integer = 1 To sd.ColCount - 2
+		For i As Integer = 1 To sd.ColumnCount(False) - 2
 			hr.Cells.AddText(If(i Mod 2 = 1, "Clock In", "Clock Out"), , clPrintData.enumBorders.ALL, clPrintData.enumBorders.BOTTOM)
 		Next
 
@@ -244,7 +244,7 @@ Partial Public Class frmAdminPrintClock
 
 		Staff.Sort(True, False)
 		For s As Integer = 0 To Staff.Count - 1
-			Dim n = Staff(s).FullName(Not LocOpts.ShowSurnameLast)
+			Dim n = Staff(s).FullName(Not LocOpts.ShowSurnameLast, False)
 			' Any existing leading "*" is removed so a star only marks terminated staff.
 			If n.StartsWith("*") Then
 				n = n.Substring(1)

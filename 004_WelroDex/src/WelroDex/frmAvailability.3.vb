@@ -35,7 +35,7 @@ Partial Public Class frmAvailability
 
         'Columns
         For lintDay = 0 To 6
-            _lvwAvailability.Columns.Add(GetWeekdayName(lintDay, True) & LookupResource(17374), 48, HorizontalAlignment.Center)
+            _lvwAvailability.Columns.Add(_comodMain.GetWeekdayNameFromGarviDexDayIndex(lintDay, True) & LookupResource(17374), 48, HorizontalAlignment.Center)
         Next
 
         'Staff filter
@@ -62,7 +62,7 @@ Partial Public Class frmAvailability
                     OrElse _comodFiles.Access.IsSystemEngineer _
                     OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Count = 0 _
                     OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(lstrDepartmentName) Then
-                    .Items.Add(lstrDepartmentName, False)
+                    .SetItemChecked(.Items.Add(lstrDepartmentName), False)
                 End If
             Next
             ' This entry is inserted after the loop so it always sits first and starts unchecked.
@@ -175,7 +175,7 @@ Partial Public Class frmAvailability
         End If
 
         lstrFilter = LookupResource(750446)
-        ApplyControlStyle(_lvwAvailability)
+        ControlTools.ControlLayout.SuspendDrawing(_lvwAvailability)
         lstrFilter = CStr(cboFilter.SelectedKey)
         ' The sorter is removed before the rows are rebuilt, so rows are not re-sorted on every
         ' add.
@@ -212,7 +212,7 @@ Partial Public Class frmAvailability
         Next
 
         _isInitialized = False
-        PrepareControlLayout(_lvwAvailability)
+        ControlTools.ControlLayout.ResumeDrawing(_lvwAvailability)
         UpdateControls()
     End Sub
 
@@ -259,5 +259,39 @@ Partial Public Class frmAvailability
 
 #End Region
 
+    ''' <summary>
+    ''' Set once the form has closed, so a call from the FormClosed handler only tidies up.
+    ''' </summary>
+    Private _formHasClosed As Boolean
+
+    Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+        _formHasClosed = True
+        MyBase.OnFormClosed(e)
+    End Sub
+
+    ''' <summary>
+    ''' Leaves the form: the availability calendar opened from it goes too, and the form closes
+    ''' unless it is already closing.
+    ''' </summary>
+    Private Sub ExitForm()
+        CloseCalendar(Me, Nothing)
+        If Not _formHasClosed AndAlso Not Me.IsDisposed Then
+            Me.Close()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Brings the list's order and buttons up to date after it has been filled: rows are added
+    ''' unsorted, so the chosen order (entry order, or start date as the reverse option says) is
+    ''' applied again, and Edit/Delete follow the selection.
+    ''' </summary>
+    Private Sub UpdateControls()
+        If chkEntryOrder.Checked Then
+            ApplyListSorting(Me, EventArgs.Empty)
+        Else
+            SortAvailabilityList()
+        End If
+        HandleSelectionChanged(Me, EventArgs.Empty)
+    End Sub
 End Class
 End Namespace

@@ -64,7 +64,7 @@ Partial Public Class frmAvailability
         ' added again for each row.
         If ag.FortnightlyCycle AndAlso _lvwAvailability.Columns.Count < 12 Then
             For i As Integer = 0 To 6
-                _lvwAvailability.Columns.Add(GetWeekdayName(i, True) & CStr(LookupResource(17374)), 48, HorizontalAlignment.Center)
+                _lvwAvailability.Columns.Add(_comodMain.GetWeekdayNameFromGarviDexDayIndex(i, True) & CStr(LookupResource(17374)), 48, HorizontalAlignment.Center)
             Next
         End If
 
@@ -82,7 +82,7 @@ Partial Public Class frmAvailability
         With itm.SubItems
             .Add(Format(ag.StartDate, DATE_FORMAT))
             .Add(Format(ag.EndDate, DATE_FORMAT))
-            .Add(Format(ParseEntryDate(ag, modSession.Username), DATE_FORMAT))
+            .Add(Format(RosterComparisons.RosterComparison.GetLastSportalDate(ag, modSession.Username), DATE_FORMAT))
         End With
 
         ' A span shorter than one cycle (under 7 days, or 14 if fortnightly) is laid out by real

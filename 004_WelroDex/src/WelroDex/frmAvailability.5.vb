@@ -102,7 +102,7 @@ Partial Public Class frmAvailability
             If CInt(DateDiff(DateInterval.Day, Detail.StartDate, Detail.EndDate)) < 5 Then
                 StartDate = Detail.StartDate
                 For i = 0 To 6
-                    If Not dtsAdded.Contains(CStr(GetWeekdayName(i, True))) Then
+                    If Not dtsAdded.Contains(CStr(_comodMain.GetWeekdayNameFromGarviDexDayIndex(i, True))) Then
                         li.SubItems.Add(StringTable.StringTable.GetMessageText(4832))
                         ' Index i + 3 assumes the row has exactly three sub-items before the seven
                         ' day cells are appended.
@@ -143,7 +143,7 @@ Partial Public Class frmAvailability
         _comodSerialise.ReadLocOpts(Me, "", "")
         _comodFiles.LocOpts.Control.ReverseAvailability = chkReverse.Checked
         _comodSerialise.WriteLocOpts(Me)
-        RefreshAvailabilityGrid()
+        PopulateAvailabilityList()
     End Sub
 
     Private Sub CloseCalendar(sender As Object, e As FormClosedEventArgs)
@@ -212,7 +212,7 @@ Partial Public Class frmAvailability
     End Sub
 
     Public Sub LoadSportalList()
-        If IsSiteUsingPortal(modSportal.SiteCodeForSportal()) Then
+        If modSportal.SiteUsingPortal(modSportal.SiteCodeForSportal()) Then
             If modSportal.SportalSiteRec.AvailabilityEnabled <> StringTable.StringTable.GetMessageText(12138) Then
                 ' The tab is only ever removed here and never added back, so a later call cannot
                 ' restore it.

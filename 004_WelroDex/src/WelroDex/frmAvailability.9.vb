@@ -186,7 +186,7 @@ Partial Public Class frmAvailability
     Private Sub OnRequestsViewChanged(sender As Object, e As System.EventArgs)
         ' The column is hidden only while printing and shown again afterwards.
         grdRequests.Cols(StringTable.StringTable.GetMessageText(750984)).Visible = False
-        PrintGrid(New clGridPrint(grdRequests, App.RosterHelpers.DefaultSiteName & CStr(LookupResource(685884)), CStr(LookupResource(685938)), True, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0))
+        Call New clGridPrint(grdRequests, App.RosterHelpers.DefaultSiteName & CStr(LookupResource(685884)), CStr(LookupResource(685938)), True, True, Nothing, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, True, 0).Print()
         grdRequests.Cols(StringTable.StringTable.GetMessageText(750984)).Visible = True
     End Sub
 

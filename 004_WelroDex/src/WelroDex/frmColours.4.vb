@@ -228,7 +228,7 @@ Partial Public Class frmColours
 
     Protected Overridable Function GetDeptButtonParent() As FlowLayoutPanel
 
-        Return cDeptRed
+        Return pnlDept
 
     End Function
 
@@ -240,7 +240,7 @@ Partial Public Class frmColours
 
     Protected Overridable Function GetStandardButtonParent() As FlowLayoutPanel
 
-        Return cStandardRed
+        Return pnlStandard
 
     End Function
 
@@ -252,8 +252,17 @@ Partial Public Class frmColours
 
     Protected Overridable Function GetQualificationButtonParent() As FlowLayoutPanel
 
-        Return cQualRed
+        Return pnlQuali
     End Function
 
+    ''' <summary>
+    ''' The date whose pay group the role colours belong to. The role list is built from the pay
+    ''' group current today, so an imported role is checked against that same group.
+    ''' </summary>
+    Private ReadOnly Property SelectedGroup As Date
+        Get
+            Return GetCurrentDate()
+        End Get
+    End Property
 End Class
 End Namespace

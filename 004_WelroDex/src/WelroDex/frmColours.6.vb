@@ -17,7 +17,7 @@ Partial Public Class frmColours
         Dim colourgb As detColour
         For i As Integer = 0 To AllowColours.Count - 1
             colourgb = AllowColours(i)
-            ApplyDeptColours(_comodFiles.Colours, colourgb.Title, colourgb.FGColour, colourgb.BGColour)
+            _comodFiles.Colours.SetDeptColours(colourgb.Title, colourgb.FGColour, colourgb.BGColour)
             colourgb = Nothing
         Next
         For i As Integer = 0 To RoleColours.Count - 1
@@ -47,7 +47,7 @@ Partial Public Class frmColours
 
         For i As Integer = 0 To GroupColours.Count - 1
             Dim grp As detColour = GroupColours(i)
-            ApplyPayGroupColColours(_comodFiles.Colours, grp.Title, grp.FGColour, grp.BGColour)
+            _comodFiles.Colours.SetPayGroupColColours(grp.Title, grp.FGColour, grp.BGColour)
             grp = Nothing
         Next
         ' The qualification colours are taken from DepartmentColours.
@@ -58,7 +58,7 @@ Partial Public Class frmColours
         Next
 
         ' Called last so it sees every colour assigned above.
-        RunJustBeforeSave(Me)
+        JustBeforeSaveAndClose()
     End Sub
 
 #End Region

@@ -6,7 +6,7 @@ Partial Public Class frmColours
 
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
-        Me.ColorDialog1 = New System.Windows.Forms.ColorDialog()
+        Me.clrPick = New System.Windows.Forms.ColorDialog()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnHighlight = New System.Windows.Forms.Button()
@@ -51,9 +51,9 @@ Partial Public Class frmColours
         Me.SplitContainer4.SuspendLayout()
         Me.SuspendLayout()
         '
-        'ColorDialog1
+        'clrPick
         '
-        Me.ColorDialog1.FullOpen = True
+        Me.clrPick.FullOpen = True
         '
         'btnCancel
         '

@@ -84,8 +84,8 @@ Partial Public Class frmLeaveRequestEnquiry
 
     Private Sub LoadStaffList(sender As Object, e As EventArgs)
         ' DoAnalyse reads _staff, so this must run first.
-        Dim p = New Cloud.DBAccess.clsSiteFiles(Username, _comodFiles.GarviDex, _comodFiles.Access, Me)
-        _staff = p.Site_Stafflist()
+        Dim p = New clsSiteFiles(Username, _comodFiles.GarviDex, _comodFiles.Access, Me)
+        _staff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(p.Site_Stafflist())
     End Sub
 
     Private Sub CopyTextToClipboard(sender As Object, e As EventArgs)

@@ -23,7 +23,7 @@ Partial Class frmLeaveRequestEnquiry
         Me.Label4 = New System.Windows.Forms.Label()
         Me.grdLBookings = New C1.Win.C1FlexGrid.C1FlexGrid()
         Me.SplitContainer5 = New System.Windows.Forms.SplitContainer()
-        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser()
+        Me.PreviewBrowser = New System.Windows.Forms.WebBrowser()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.lblDateSent = New System.Windows.Forms.Label()
         Me.lblSubject = New System.Windows.Forms.Label()
@@ -320,21 +320,21 @@ Partial Class frmLeaveRequestEnquiry
         '
         'SplitContainer5.Panel1
         '
-        Me.SplitContainer5.Panel1.Controls.Add(Me.WebBrowser1)
+        Me.SplitContainer5.Panel1.Controls.Add(Me.PreviewBrowser)
         Me.SplitContainer5.Panel1.Controls.Add(Me.Panel2)
         Me.SplitContainer5.Panel2Collapsed = True
         Me.SplitContainer5.Size = New System.Drawing.Size(333, 502)
         Me.SplitContainer5.SplitterDistance = 411
         Me.SplitContainer5.TabIndex = 1
         '
-        'WebBrowser1
+        'PreviewBrowser
         '
-        Me.WebBrowser1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.WebBrowser1.Location = New System.Drawing.Point(0, 100)
-        Me.WebBrowser1.MinimumSize = New System.Drawing.Size(20, 20)
-        Me.WebBrowser1.Name = CStr(LookupTextById(214606))
-        Me.WebBrowser1.Size = New System.Drawing.Size(333, 402)
-        Me.WebBrowser1.TabIndex = 0
+        Me.PreviewBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PreviewBrowser.Location = New System.Drawing.Point(0, 100)
+        Me.PreviewBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.PreviewBrowser.Name = CStr(LookupTextById(214606))
+        Me.PreviewBrowser.Size = New System.Drawing.Size(333, 402)
+        Me.PreviewBrowser.TabIndex = 0
         '
         'Panel2
         '

@@ -2,6 +2,31 @@ Namespace WelroDex
 Public Class frmNewLookClockTimesEdit
     Inherits frmAdminClockEdit
 
+
+    ''' <summary>
+    ''' Opens the restyled clock-times editor for a day. Each inherited control is swapped for its
+    ''' restyled counterpart before the inherited setup runs, so that setup fills the visible ones;
+    ''' the staff combo stays apart, as the overrides below fill and read ncoStaff.
+    ''' </summary>
+    Public Sub New(ByVal ParentForm As frmNewLookClockTimes, ByVal ClockDate As DateTime, ByVal DayIndex As Integer, Optional ByVal EditStaffCode As String = "")
+
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        AppSettings.ControlHelpers.ReplaceControl(lvwTimes, nlvTimes)
+        AppSettings.ControlHelpers.ReplaceControl(btnOK, nbtDone)
+        AppSettings.ControlHelpers.ReplaceControl(btnCancel, nbtCancel)
+        AppSettings.ControlHelpers.ReplaceControl(btnCreate, nbtCreate)
+        AppSettings.ControlHelpers.ReplaceControl(btnEdit, nbtEdit)
+        AppSettings.ControlHelpers.ReplaceControl(btnDelete, nbtDelete)
+        AppSettings.ControlHelpers.ReplaceControl(lblStaff, NewLabel1)
+
+        If Not ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then
+            ' Skipped in the designer so no clock files are read there.
+            Initialise(ParentForm, ClockDate, DayIndex, EditStaffCode)
+        End If
+
+    End Sub
     Private Sub ncoStaff_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ncoStaff.SelectedIndexChanged
         cboStaff_SelectedIndexChanged(sender)
     End Sub

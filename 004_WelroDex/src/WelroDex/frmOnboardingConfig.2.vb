@@ -35,7 +35,7 @@ Partial Public Class frmOnboardingConfig
         _refreshTimer.Interval = 100
         ' The timer stays stopped until re-enabled, and the 100 ms interval takes effect then.
         _refreshTimer.Enabled = False
-        AddHandler _refreshTimer.Tick, AddressOf HandleInitialize
+        AddHandler _refreshTimer.Tick, AddressOf InitFields
     End Sub
 
     Public Sub LoadSuperFunds()

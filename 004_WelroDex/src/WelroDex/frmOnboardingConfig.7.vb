@@ -16,8 +16,8 @@ Partial Public Class frmOnboardingConfig
         If openFileDialog.ShowDialog <> DialogResult.OK Then Exit Sub
 
         sp = New SportalFileStore(CStr(GetObjectByIndex(456754)), StringResources2.StringTable.GetMessageText(456766))
-        AddStoreFile(sp, openFileDialog.FileName)
-        WriteFileToServer(sp, GetObjectByIndex(456754))
+        sp.AddFile(openFileDialog.FileName)
+        sp.WriteToServer(CStr(GetObjectByIndex(456754)))
 
     End Sub
 
@@ -65,7 +65,7 @@ Partial Public Class frmOnboardingConfig
         ' An empty prompt ID means a new prompt. Otherwise the prompt with that ID in the chosen
         ' section is edited in place.
         If respID = "" Then
-            AddUserPrompt(sec, CType(GetCustomPromptTextBox(Me), TextBox).Text, chkCustomPromptEnabled.Checked, CType(GetUserPromptOptionListTextBox(Me), TextBox).Text, CType(cmbPromptType.SelectedValue, Staff_OnBoarding.UserPrompt.eOnboardingInputTypes))
+            sec.AddPrompt(CType(GetCustomPromptTextBox(Me), TextBox).Text, chkCustomPromptEnabled.Checked, CType(GetUserPromptOptionListTextBox(Me), TextBox).Text, CType(cmbPromptType.SelectedValue, Staff_OnBoarding.UserPrompt.eOnboardingInputTypes))
         Else
             editPrompt = sec.UserPrompts(respID)
             SetPromptOptionList(editPrompt, CType(GetUserPromptOptionListTextBox(Me), TextBox).Text)
@@ -106,7 +106,7 @@ Partial Public Class frmOnboardingConfig
         seccode = CStr(cmbCustomPromptSections.SelectedValue)
         myindex = CInt(Val(CType(GetCustomPromptSeqTextBox(Me), TextBox).Text))
         promptID = txtPromptID.Text
-        RemoveUserPrompt(_promptSections.Item(seccode), promptID)
+        _promptSections.Item(seccode).RemovePrompt(promptID)
 
         LoadPromptsGrid(_promptSections)
         ClearPromptFields(Nothing, Nothing)

@@ -102,5 +102,37 @@ Partial Public Class frmOnboardingConfig
     Friend Shared Sub SetPromptType(ByVal target As Object, ByVal value As UserPrompt.eOnboardingInputTypes)
         DirectCast(target, UserPrompt).PromptType = value
     End Sub
+
+    ''' <summary>The portal site this configuration belongs to.</summary>
+    Private Shared Function GetSiteCode() As String
+        Return modSportal.SiteCodeForSportal()
+    End Function
+
+    Private Shared Function ThisSiteNameContextToSite() As String
+        Return modSportal.SiteCodeForSportal()
+    End Function
+
+    ''' <summary>The attachments are stored in a folder of their own for each portal site.</summary>
+    Private ReadOnly Property VirtualGroupPath As String
+        Get
+            Return ThisSiteNameContextToSite()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A contact's mobile or phone number: digits, with spaces, brackets, dashes and a leading
+    ''' plus allowed between them, and at least one digit.
+    ''' </summary>
+    Private Shared Function IsValidInput(ByVal number As String) As Boolean
+        Dim digits As Integer = 0
+        For Each c As Char In number.Trim()
+            If Char.IsDigit(c) Then
+                digits += 1
+            ElseIf " ()-+".IndexOf(c) < 0 Then
+                Return False
+            End If
+        Next
+        Return digits > 0 AndAlso number.Trim().LastIndexOf("+"c) <= 0
+    End Function
 End Class
 End Namespace

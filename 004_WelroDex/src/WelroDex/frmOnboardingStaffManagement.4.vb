@@ -146,7 +146,7 @@ Partial Public Class frmOnboardingStaffManagement
             aNoEntryFoundInControls.Add(StringTable.StringTable.GetMessageText(459474))
             aControl = txtEmail
         End If
-        If txtEmail.Text.Trim <> "" AndAlso Not IsValidLookupValue(txtEmail.Text) Then
+        If txtEmail.Text.Trim <> "" AndAlso Not OnBoardingSupport.SportalHelpers.IsValidEmailAddress(txtEmail.Text) Then
             aNoEntryFoundInControls.Add(StringTable.StringTable.GetMessageText(459536))
             aControl = txtEmail
         End If

@@ -103,9 +103,9 @@ Partial Public Class frmOnboardingStaffManagement
         ' onboarding record can be built from that entry.
         If onboardee Is Nothing Then
 
-            If EmailAddr <> "" AndAlso CheckStaffInList(EmailAddr, _staff, _staffList) Then
+            If EmailAddr <> "" AndAlso MailServices.OnboardingEmailHelper.HasMatchingEmail(EmailAddr, _staff, _staffList) Then
 
-                stfEntry = CType(FindStaffInList(EmailAddr, _staff, _staffList), clStaff.Entry)
+                stfEntry = MailServices.OnboardingEmailHelper.FindMatchingEntry(EmailAddr, _staff, _staffList)
 
                 msg = StringTable.StringTable.GetMessageText(460100) & EmailAddr & StringTable.StringTable.GetMessageText(460140)
                 msg = msg & stfEntry.FirstName & StringTable.StringTable.GetMessageText(4832) & stfEntry.Surname
@@ -122,8 +122,8 @@ Partial Public Class frmOnboardingStaffManagement
                 If WantImport Then
                     onboardee = New OnBoardingStaffInfo()
                     With onboardee
-                        .DefaultDepartment = ResolveStringPair(Cloud.Session.modSession.Username, stfEntry.Code)
-                        .DisplayName = MatchStringPair(Cloud.Session.modSession.Username, stfEntry.Code)
+                        .DefaultDepartment = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, stfEntry.Code)
+                        .DisplayName = RosterRules2.StaffRosterHelpers.GetStaffDisplayName(Cloud.Session.modSession.Username, stfEntry.Code)
                         ' DOB and start date are copied only when the staff entry has them,
                         ' otherwise the record keeps its own defaults.
                         If Not stfEntry.UnknownDOB Then .DOB = stfEntry.DOB

@@ -76,8 +76,8 @@ Partial Public Class frmOnboardingStaffManagement
                 End If
             End If
         Next
-        EndMessageText = ProcessStaffOnboarding(GetSportalSiteCode(), CurrentOnboardEmployee)
-        FirstName = ExpandTemplate(GetSportalSiteCode())
+        EndMessageText = MailServices.OnboardingEmailHelper.BuildWelcomeEmail(CStr(GetSportalSiteCode()), CurrentOnboardEmployee)
+        FirstName = MailServices.OnboardingEmailHelper.BuildSiteNotice(CStr(GetSportalSiteCode()))
         Attachments_Standard = New List(Of String)
         Config = _onBoardingConfig
         For i As Integer = 0 To Config.ListOfStandardEmailAttachments.Count - 1
@@ -101,8 +101,8 @@ Partial Public Class frmOnboardingStaffManagement
             CurrentOnboardEmployee.WelcomeEmailSentOn = Now
             ' Records the recipients from the preview's To field, which may differ from the
             ' address passed in.
-            SetWelcomeEmailSentToEmail(CurrentOnboardEmployee, GetEmailToText(Dlg).Text)
-            SaveStaffInfo(GetStaffPinCode(CurrentOnboardEmployee), CurrentOnboardEmployee, Staff_OnBoarding.OnBoardingConfig.eUpdateactions.Save)
+            SetWelcomeEmailSentToEmail(CurrentOnboardEmployee, Dlg.txtEmailTo.Text)
+            OnBoardingSupport.SportalHelpers.SendStaffEmail(CStr(GetStaffPinCode(CurrentOnboardEmployee)), CurrentOnboardEmployee, Staff_OnBoarding.OnBoardingConfig.eUpdateactions.Save)
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Sent", MsgBoxStyle.OkOnly, Nothing)
         End If
         ' Runs whether or not the email was sent.
@@ -168,7 +168,7 @@ Partial Public Class frmOnboardingStaffManagement
         PreviewBrowser.Document.Title = CurrentOnboardEmployee.FirstName & "_" & CurrentOnboardEmployee.SurName
         PreviewBrowser.Document.Write(EmailText)
         PreviewBrowser.Document.Title = CurrentOnboardEmployee.FirstName & "_" & CurrentOnboardEmployee.SurName
-        RefreshPreviewBrowser(PreviewBrowser)
+        PreviewBrowser.Refresh()
     End Sub
 
     Private Sub ExportTfnDeclaration(sender As Object, e As EventArgs)

@@ -36,23 +36,23 @@ Partial Public Class frmOnboardingStaffManagement
         ' InStrRev gives the position of the last occurrence of the separator text, so only the
         ' final segment of the stored name decides the extension. If the text is absent, InStrRev
         ' returns 0.
-        sExtension = CStr(GetMidText(sStoredName, InStrRev(CStr(sStoredName), StringTable.StringTable.GetMessageText(17374))))
+        sExtension = CStr(Mid(CStr(sStoredName), InStrRev(CStr(sStoredName), StringTable.StringTable.GetMessageText(17374))))
 
         Dim dlgSave As SaveFileDialog = New SaveFileDialog()
         ' The suggested name is first name, resource text, surname, resource text and then the
         ' extension taken from the stored file. This keeps the saved copy's file type the same as
         ' the stored one.
         sFileName = CStr(GetFirstName(CurrentOnboardEmployee)) & CStr(GetResourceString(4832)) & CurrentOnboardEmployee.Surname & CStr(GetResourceString(460948)) & sExtension
-        SetSelectedFileName(dlgSave, sFileName)
+        dlgSave.FileName = sFileName
 
-        If ShowCommonDialog(dlgSave) = Windows.Forms.DialogResult.OK Then
+        If dlgSave.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' The copy is written only after the dialog returns OK. Cancelling leaves the disk
             ' untouched and skips the open prompt.
-            CType(GetSfnDeclarationAttachment(CurrentOnboardEmployee), SportalFileStore).GetFileToDisk(CStr(GetSelectedFileName(dlgSave)), "")
+            CType(GetSfnDeclarationAttachment(CurrentOnboardEmployee), SportalFileStore).GetFileToDisk(dlgSave.FileName, "")
             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetResourceString(460796)), MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
                 ' This opens the path just written, so it runs only after GetFileToDisk has
                 ' returned and only on a Yes answer.
-                StartProcess(GetSelectedFileName(dlgSave))
+                StartProcess(dlgSave.FileName)
             End If
         End If
 
@@ -72,7 +72,7 @@ Partial Public Class frmOnboardingStaffManagement
         ' The body is built from the current site code and employee. The recipient is the
         ' configured centralised payroll contact.
         sBody = MailServices.OnboardingEmailHelper.BuildPayrollEmail(Me, CStr(GetSportalSiteCode()), CurrentOnboardEmployee)
-        sSubject = CStr(ResolveFilePath(GetSportalSiteCode()))
+        sSubject = MailServices.OnboardingEmailHelper.BuildSiteNotice(CStr(GetSportalSiteCode()))
         sFrom = CStr(GetEmailForgot(_comodFiles.Access))
         sEmail = CStr(GetContactEmail(_onBoardingConfig.Centralised_Payroll_Contact))
 
@@ -100,9 +100,8 @@ Partial Public Class frmOnboardingStaffManagement
     End Sub
 
     Private Sub PrintOnboardingPreview(sender As Object, e As EventArgs)
-        ' Previews whatever document the browser control holds at the time of the click. The cast
-        ' throws InvalidCastException if GetWb returns something that is not a WebBrowser.
-        DirectCast(GetWb(Me), WebBrowser).ShowPrintPreviewDialog()
+        ' Previews whatever document the preview browser holds at the time of the click.
+        PreviewBrowser.ShowPrintPreviewDialog()
     End Sub
 
     Private Sub ClearStoreSelection(sender As Object, e As EventArgs)
@@ -110,7 +109,7 @@ Partial Public Class frmOnboardingStaffManagement
         ' Visual Basic, so an unset value also takes this branch.
         If InvokeLateGet(sender, Nothing, GetResourceString(27414), New Object() {}, Nothing, Nothing, Nothing) = "" Then
             ' New Object(0) {} is a one-element array whose element is Nothing.
-            AssignLateProperty(sender, Nothing, GetResourceString(26234), New Object(0) {}, Nothing, Nothing)
+            Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateSet(sender, Nothing, CStr(GetResourceString(26234)), New Object(0) {}, Nothing, Nothing)
         End If
     End Sub
 
@@ -118,7 +117,7 @@ Partial Public Class frmOnboardingStaffManagement
         ' The combo is enabled before it is activated because a disabled control cannot take
         ' focus.
         SetControlEnabled(GetCmbStatus(Me), True)
-        ActivateControl(cmbStatus)
+        cmbStatus.Select()
     End Sub
 
     ''' <summary>

@@ -23,7 +23,7 @@ Partial Public Class frmQualification_API
         Dim rowIndex As Integer
 
         If grdQualifications.usrSelectedRows.Count = 0 Then Exit Sub
-        If RichMessageBox(Me, CStr(GetResourceText(211936) & grdQualifications.usrSelectedRows(0).Cells(0).Value), _
+        If MessageBox.Show(Me, CStr(GetResourceText(211936) & grdQualifications.usrSelectedRows(0).Cells(0).Value), _
                     StringTable.StringTable.GetMessageText(143256), _
                     MessageBoxButtons.YesNo) <> DialogResult.Yes Then Exit Sub
 
@@ -157,7 +157,7 @@ Partial Public Class frmQualification_API
 
             'Set Colours
             If updateColours = True AndAlso GarviDex.ThisLocationIsPayrollBureau = False Then
-                ApplyQualificationColours(Colours, CStr(grdQualifications(0, i).Value), grdQualifications(0, i).ForeColour, grdQualifications(0, i).BackColour)
+                Colours.SetQualificationColours(CStr(grdQualifications(0, i).Value), grdQualifications(0, i).ForeColour, grdQualifications(0, i).BackColour)
             End If
         Next
         Return True

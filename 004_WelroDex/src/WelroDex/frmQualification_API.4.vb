@@ -82,7 +82,7 @@ Partial Public Class frmQualification_API
 
             ' Clear first so that qualifications now unticked, and dates now blank, do not survive
             ' from the earlier save.
-            ClearQualifications(RosterRules2.StaffRosterHelpers.GetQualifications(siteName, CStr(grdEmployee.usrRows(rowIndex).Tag)))
+            RosterRules2.StaffRosterHelpers.GetQualifications(siteName, CStr(grdEmployee.usrRows(rowIndex).Tag)).Clear()
 
             staffIndex = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(_comodFiles.StaffAPI, CStr(grdEmployee.usrRows(rowIndex).Tag), False)
             sites = New APIUnorderedUniqueList(Of String)
@@ -104,7 +104,7 @@ Partial Public Class frmQualification_API
                     ' The current site was already cleared above.
                     If Not sites(siteIndex) = siteName Then
 
-                        ClearQualifications(RosterRules2.StaffRosterHelpers.GetQualifications(CStr(sites(siteIndex)), CStr(grdEmployee.usrRows(rowIndex).Tag)))
+                        RosterRules2.StaffRosterHelpers.GetQualifications(CStr(sites(siteIndex)), CStr(grdEmployee.usrRows(rowIndex).Tag)).Clear()
 
                     End If
 
@@ -196,7 +196,7 @@ Partial Public Class frmQualification_API
 
             ' The bureau may keep a site's staff under a separate payroll location. An empty value
             ' means the site name is used as the path.
-            x = FindSite(_comodFiles.GarviDex.Sites, siteName)
+            x = _comodFiles.GarviDex.Sites.IndexOf(siteName)
 
             If x <> -1 Then
 
@@ -250,7 +250,7 @@ Partial Public Class frmQualification_API
 
         Dim frm As Form
 
-        If Not IsComponentSited(Me) Then
+        If Not Me.DesignMode Then
 
             frm = Me
 
@@ -315,7 +315,7 @@ Partial Public Class frmQualification_API
 
                     ' The combo already shows the new site. The unsaved data belongs to the
                     ' previous one, so take its name from _previousSiteIndex.
-                    PreviousSiteIndex = FindSiteIndexByFullName(_comodFiles.GarviDex.Sites, CStr(cboSite.Items(_previousSiteIndex)))
+                    PreviousSiteIndex = _comodFiles.GarviDex.Sites.IndexOfFullSiteName(CStr(cboSite.Items(_previousSiteIndex)))
 
                     If PreviousSiteIndex = -1 Then Exit Sub
 

@@ -164,6 +164,13 @@ Partial Public Class frmQualification_API
 
 #End Region
 
+
+    ''' <summary>
+    ''' Joins a qualification's name to the caption of its issued and valid date columns.
+    ''' </summary>
+    Private NotInheritable Class UIConstants
+        Public Const CELL_DELIMITER As String = " "
+    End Class
 End Class
 
 End Namespace

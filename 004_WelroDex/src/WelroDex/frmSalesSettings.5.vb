@@ -119,14 +119,14 @@ Partial Public Class frmSalesSettings
             .DataSource = Nothing
             .DisplayMember = "Name"
             .ValueMember = "Name"
-            .DataSource = GetCurrentLinkedDepts(_comodFiles.GlobalSettings.POSInterfaceSettings)
+            .DataSource = _comodFiles.GlobalSettings.POSInterfaceSettings.CurrentLinkedDepts()
         End With
 
         ' When no default is set, or reading it throws, the first entry of the list becomes the
         ' default. An empty list makes the index throw, and inside the Catch that exception is not
         ' handled here.
         Try   'the setup If there is no default link to UNIT+DEPT
-            If IsTextEmpty(_comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC) Then
+            If String.IsNullOrEmpty(_comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC) Then
                 _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC = DeptOrCCList()(0)
             End If
 
@@ -162,7 +162,7 @@ Partial Public Class frmSalesSettings
             _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.AddUnitToDept_Or_CC(toBusUnit, sdept)
             GetCurrentUnitsListBox(Me).Items.Add(sdept)
             GetPosUnitTextBox(Me).Text = ""
-            SelectControl(GetPosUnitTextBox(Me))
+            CType(GetPosUnitTextBox(Me), Control).Select()
         Else
             For i As Object = 0 To NewLookObject.Count - 1
                 ' Both resource texts are stripped from the caption, so only the remaining name is
@@ -173,7 +173,7 @@ Partial Public Class frmSalesSettings
                     _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.AddUnitToDept_Or_CC(toBusUnit, sdept)
                     GetCurrentUnitsListBox(Me).Items.Add(sdept)
                     GetPosUnitTextBox(Me).Text = ""
-                    SelectControl(GetPosUnitTextBox(Me))
+                    CType(GetPosUnitTextBox(Me), Control).Select()
                 End If
             Next
             LoadScannedItems()

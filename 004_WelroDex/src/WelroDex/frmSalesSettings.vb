@@ -99,5 +99,17 @@ Partial Public Class frmSalesSettings
     Friend Shared Function GetSecretTextBox(ByVal target As Object) As Object
         Return DirectCast(target, frmSalesSettings).txtSecret
     End Function
+
+    ' Outside a capture the scanned tills are ticked in the till combo's own list.
+    Friend Shared Function GetUnitsListBox(ByVal target As Object) As CheckedListBox
+        Return DirectCast(target, frmSalesSettings).cmbTills.cb
+    End Function
+
+    ' The linked departments show and return their names, as the default link combo does.
+    Private Shared Sub BindUnitstoCombo(ByVal combo As ComboBox, ByVal linkedDepts As DataTable)
+        combo.DisplayMember = "Name"
+        combo.ValueMember = "Name"
+        combo.DataSource = linkedDepts
+    End Sub
 End Class
 End Namespace

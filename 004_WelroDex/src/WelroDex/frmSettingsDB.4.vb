@@ -11,7 +11,7 @@ Partial Public Class frmSettingsDB
     ''' </summary>
     Public Sub New(ByVal RunningParallel As Boolean, ByVal PayrollFormat As enmPayrollFormat, ByVal Mappings As clGlobalSettings)
         MyBase.New()
-        RunExternalInitialization()
+        InitializeSettingsControls()
 
         Dim bShowRegFix As Boolean
         Dim bShowSynch As Boolean

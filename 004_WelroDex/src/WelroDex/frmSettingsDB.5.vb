@@ -44,7 +44,7 @@ Namespace WelroDex
                 ' The company file key is the site name when this location is a centralised
                 ' payroll bureau, and the session user name otherwise. The Tag set below uses the
                 ' same rule.
-                fileIndex = FindCompanyFileIndex(existing, If(_comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau, _comodFiles.GarviDex.Sites(siteIndex).SiteName, Cloud.Session.modSession.Username))
+                fileIndex = existing.IndexOfCompanyFile(If(_comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau, _comodFiles.GarviDex.Sites(siteIndex).SiteName, Cloud.Session.modSession.Username))
 
                 ' With no saved company file, blank cells stand in so the later columns still line
                 ' up.

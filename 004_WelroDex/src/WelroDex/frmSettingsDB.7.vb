@@ -26,7 +26,7 @@ Partial Public Class frmSettingsDB
             Exit Sub
         End If
 
-        If Not ValidateSettings(Me) Then Exit Sub
+        If Not GetLogin(Me) Then Exit Sub
 
         ' If the user settings cannot be read, the dialog closes without saving anything.
         If Not _comodSerialise.ReadUserSettingsAPI2_0(Me, Cloud.Session.Username, StoredUserSettings, PendingUserSettings, True, False) Then
@@ -142,7 +142,7 @@ Partial Public Class frmSettingsDB
             _comodFiles.LocOpts.LocalPayrollMyMYOBEmail = txtMyMYOBEmail.Text
             _comodFiles.LocOpts.LocalPayrollMyMYOBPassword = txtMyMYOBPassword.Text
         End If
-        WriteLocalOptions(Me)
+        _comodSerialise.WriteLocOpts(Me)
 
         cmyob.UseMYOBCloud = Not chkMYOBIP.Checked
 

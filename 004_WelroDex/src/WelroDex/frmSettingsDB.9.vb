@@ -201,7 +201,7 @@ Partial Public Class frmSettingsDB
     Private Sub ApplyMyobCloudDefaults(ByVal sender As Object, ByVal e As EventArgs)
         If _comodMain.UsingMYOBCloud(mRunningParallel) Then
             chkNoNegOne.Checked = True
-            Call EnableCheckBox(chkNoNegOne, False)
+            chkNoNegOne.Enabled = False
         ElseIf chkMYOBIP.Checked Then
         Else
             chkNoNegOne.Checked = False

@@ -218,5 +218,21 @@ Partial Class frmSettingsDB
     Friend Shared Sub SetOptionContainerHidden(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, Global.WelroDex.uctGroupOption).HideContainer = value
     End Sub
+
+    Friend Shared Function GetMaxTimeoutCheck(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmSettingsDB).chkMaxTimeoutMYOB
+    End Function
+
+    Friend Shared Function GetMyobEmailBox(ByVal target As Object) As TextBox
+        Return DirectCast(target, frmSettingsDB).txtMyMYOBEmail
+    End Function
+
+    Friend Shared Function GetOnlyCheckRadio(ByVal target As Object) As uctGroupOption
+        Return DirectCast(target, frmSettingsDB).radOnlyCheckHourly
+    End Function
+
+    Friend Shared Function GetSplitTimesheetGroup(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmSettingsDB).chkSplitTimesheetBatches
+    End Function
 End Class
 End Namespace

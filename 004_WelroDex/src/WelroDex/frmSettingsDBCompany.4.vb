@@ -37,7 +37,7 @@ Partial Public Class frmSettingsDBCompany
 
             If db IsNot Nothing Then
 
-                If CanRefreshTimesheetColumnCodes(db) Then
+                If db.AllowRefreshTimesheetColumnCodeList() Then
 
                     ' A failed refresh leaves the combo unfilled. The Finally block still restores
                     ' the cursor.

@@ -73,5 +73,13 @@ Partial Public Class frmSettingsDBCompany
     Friend Shared Function GetXeroAuthButton(ByVal target As Object) As Object
         Return DirectCast(target, frmSettingsDBCompany).btnXeroSingleAuth
     End Function
+
+    Friend Shared Function GetTaldetecCompanyNoBox(ByVal target As Object) As TextBox
+        Return DirectCast(target, frmSettingsDBCompany).txtTaldetecCoNo
+    End Function
+
+    Friend Shared Function GetTrackingCategoriesBox(ByVal target As Object) As ComboBox
+        Return DirectCast(target, frmSettingsDBCompany).cbTrackingCats
+    End Function
 End Class
 End Namespace

@@ -151,7 +151,7 @@ Partial Public Class frmSimpleSalonIntegration
             End With
         End Using
 
-        ApplyControlFormat(fpRosterTypes)
+        ControlTools.ControlLayout.Apply(fpRosterTypes)
         btnSaveRosterTypesMApping.Enabled = True
     End Sub
 
@@ -185,7 +185,7 @@ Partial Public Class frmSimpleSalonIntegration
         Next
 
         s.RosterTypeMappings = mappings
-        WriteSiteInfo(s)
+        s.doWrite()
 
         Dim sites As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = BridaToSync.RosterSync2.LoadSiteInfos(Me.AccessibleSites, True, False)
         Dim siteList As List(Of SimpleSalonAPI.SimpleSalonSiteInfo) = sites

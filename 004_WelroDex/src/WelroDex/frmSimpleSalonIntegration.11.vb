@@ -68,8 +68,8 @@ Namespace WelroDex
             RosterErrors = New System.Collections.Generic.SortedList(Of String, List(Of SimpleSalonAPI.SSError))
 
             For SiteIndex = 0 To PPList.Count - 1
-                CType(GetProgressBar(Me), ProgressBar).Maximum = PPList.Count
-                CType(GetProgressBar(Me), ProgressBar).Value = SiteIndex + 1
+                pbload.Maximum = PPList.Count
+                pbload.Value = SiteIndex + 1
                 Application.DoEvents()
 
                 ' Master and disabled sites still move the progress bar but fetch nothing.
@@ -80,7 +80,7 @@ Namespace WelroDex
                     lblprogress.Text = StringResources2.StringTable.GetMessageText(670784) & SiteIndex.ToString & CStr(GetIndexedValue(17368)) & (PPList.Count - 1).ToString & CStr(GetIndexedValue(4832)) & AS_SI.SiteName
                     Application.DoEvents()
 
-                    LS = CType(ReadGarvidexData(SiteCode), clGarviDexSettings)
+                    LS = ReadGarvidexData(SiteCode)
 
                     ' The shared GarviDex settings are swapped for this branch's settings while its
                     ' weeks are fetched. They are put back after the week loop, so the next site
@@ -143,7 +143,7 @@ Namespace WelroDex
                 ' A site code not found in PPList (-1) is skipped, so none of its shifts are
                 ' shown.
                 prog = BridaToSync.RosterSync2.IndexOfSiteCode(PPList, opListSiteName)
-                Staff = CType(StaffForSite(opListSiteName), ObsaTo.Core.StaffList)
+                Staff = ExternalInterfaces.BridatoData.ReadStaffForSite(opListSiteName)
                 If prog >= 0 Then
                     SI = PPList(prog)
                     opList = RosterList(opListSiteName)
@@ -154,8 +154,8 @@ Namespace WelroDex
                                 Op_Roster = RList.rosters(RosIdx)
                                 opID = Op_Roster.operator_id
                                 CompanyID = Op_Roster.company_id
-                                RStart = GetRosterStartLocal(Op_Roster)
-                                REnd = GetRosterEndLocal(Op_Roster)
+                                RStart = Op_Roster.StrictLocal_time_start
+                                REnd = Op_Roster.StrictLocal_time_end
 
                                 ' These placeholders stay when the company/operator pair has no
                                 ' mapping (the lookup returns "").
@@ -174,8 +174,8 @@ Namespace WelroDex
                                 ' keeps one row per operator per day, and later shifts on that day
                                 ' join the same row.
                                 rwSearch = CStr(GetIndexedValue(670572)) & Util.MakeSel(SI.CompanyIDs)
-                                rwSearch = rwSearch & CStr(GetIndexedValue(670602)) & CStr(SquoteText(Util, CStr(opID)))
-                                rwSearch = rwSearch & CStr(GetIndexedValue(670642)) & CStr(SquoteText(Util, RDate.ToString(CStr(GetIndexedValue(12760)))))
+                                rwSearch = rwSearch & CStr(GetIndexedValue(670602)) & Util.Squote(CStr(opID))
+                                rwSearch = rwSearch & CStr(GetIndexedValue(670642)) & Util.Squote(RDate.ToString(CStr(GetIndexedValue(12760))))
 
                                 DRs = dt.Select(rwSearch)
                                 ' Only a new row gets its identity columns filled. An existing row

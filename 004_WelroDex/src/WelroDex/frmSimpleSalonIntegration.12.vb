@@ -55,7 +55,7 @@ Partial Public Class frmSimpleSalonIntegration
         siteInfo.Enabled = True
 
         'Save to database
-        If AddSimpleSalonSiteToDB(siteInfo, modSession.Username) Then
+        If siteInfo.doWrite() Then
             Success = True
         End If
 
@@ -71,7 +71,7 @@ Partial Public Class frmSimpleSalonIntegration
     Private Sub GenerateRoster(sender As System.Object, e As System.EventArgs)
 
         Dim userId As String = CStr(cboSiteMappingsiteList.SelectedValue)
-        Dim thisCredential As clGarviDexSettings = CType(ReadGarvidexData(userId), clGarviDexSettings)
+        Dim thisCredential As clGarviDexSettings = ReadGarvidexData(userId)
 
         Dim newStartDate As Date = dtRosterstartDate.Value
         ' The range is inclusive, so 13 days gives a fortnight and 6 a week: a start on day 1 ends
@@ -285,6 +285,13 @@ Partial Public Class frmSimpleSalonIntegration
 
 #End Region
 
+
+    ''' <summary>The site's settings as read from the server; Nothing when they cannot be read.</summary>
+    Private Function ReadGarvidexData(ByVal siteCode As String) As clGarviDexSettings
+        Dim settings As clGarviDexSettings = Nothing
+        If Not _comodSerialise.ReadGarviDexSettingsFromAPI(Me, siteCode, settings, True, True) Then Return Nothing
+        Return settings
+    End Function
 End Class
 End Namespace
 

@@ -21,7 +21,7 @@ Partial Public Class frmUserSetup
 
     Public Sub LoadDropDowns()
         Dim dd As ComboBox
-        If Not IsPortalSite(Cloud.Session.modSession.Username) Then
+        If Not modSportal.SiteUsingPortal(Cloud.Session.modSession.Username) Then
             uctRosterchangeemail.Text = StringTable.StringTable.GetMessageText(813776)
         End If
         ' Clearing first means calling this again rebuilds the list instead of adding duplicate
@@ -30,7 +30,7 @@ Partial Public Class frmUserSetup
         dd = cmbPublishingOption
         ' Portal sites get three publishing choices and other sites get two, so a selected index
         ' can mean a different option on each kind of site.
-        If Not IsPortalSite(Cloud.Session.modSession.Username) Then
+        If Not modSportal.SiteUsingPortal(Cloud.Session.modSession.Username) Then
             dd.Items.AddRange(New Object() {LoadResource(813830), StringTable.StringTable.GetMessageText(813754)})
         Else
             dd.Items.AddRange(New Object() {LoadResource(813856), LoadResource(813736), LoadResource(813724)})

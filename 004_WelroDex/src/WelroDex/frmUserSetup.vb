@@ -252,5 +252,17 @@ Partial Public Class frmUserSetup
     Friend Shared Sub RemoveComboItemAt(ByVal items As Object, ByVal index As Integer)
         DirectCast(items, ComboBox.ObjectCollection).RemoveAt(index)
     End Sub
+
+    Friend Shared Function ComboContainsItem(ByVal items As Object, ByVal item As Object) As Boolean
+        Return DirectCast(items, ComboBox.ObjectCollection).Contains(item)
+    End Function
+
+    Friend Shared Function GetCustomHeaderGroupCheck(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmUserSetup).chkCustomHeader
+    End Function
+
+    Friend Shared Function GetPublishGroupCheck(ByVal target As Object) As uctGroupCheck
+        Return DirectCast(target, frmUserSetup).uctGroupChkPublish
+    End Function
 End Class
 End Namespace

@@ -1,5 +1,5 @@
-Imports ObsaTo = ObsaTo
-Imports SolriNia = SolriNia
+Imports ObsaTo
+Imports SolriNia
 Imports WelroDex.TimesheetUtilsv2_0._Shift
 Imports WelroDex.TimesheetUtilsv2_0._Split
 Imports WelroDex.StaffUtilsv2_0._StaffListItem
