@@ -150,7 +150,7 @@ Module TimesheetPrinter
     ' Past 15 columns, every column but the first drops to 8 point centred so the section fits.
     If printData.MaxColumnsInASection() > 15 Then
       For si = 0 To printData.Sections.Count - 1
-        For ci = 1 To printData.Sections(si).NumColumns(False) - 1
+        For ci = 1 To printData.Sections(si).ColumnCount(False) - 1
           printData.Sections(si).ApplyColumnStyle(ci, enumTextAlignment.MiddleCentre, 8, FontStyle.Regular, enumBorders.All)
         Next ci
 
@@ -354,7 +354,7 @@ Module TimesheetPrinter
           If printData.MaxColumnsInASection() > 15 Then
             For t As Integer = pdsIndex To printData.Sections.Count - 1
               'Apply special formatting to deal with large numbers of weeks. Repeat for each section.
-              For colnum As Integer = 1 To printData.Sections(t).NumColumns(False) - 1
+              For colnum As Integer = 1 To printData.Sections(t).ColumnCount(False) - 1
                 printData.Sections(t).ApplyColumnStyle(colnum, enumTextAlignment.MiddleCentre, 8, FontStyle.Regular, enumBorders.All)
               Next colnum
               printData.Sections(t).ApplyHeadingRowStyle(0, enumTextAlignment.MiddleCentre, 8, FontStyle.Bold, enumBorders.All)
@@ -725,7 +725,7 @@ Module TimesheetPrinter
 
       secdetail.ApplyColumnStyle(0, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, enumBorders.All)
 
-      For i As Integer = 1 To secdetail.NumColumns(False) - 1
+      For i As Integer = 1 To secdetail.ColumnCount(False) - 1
         secdetail.ApplyColumnStyle(i, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, enumBorders.All)
 
       Next
@@ -1085,7 +1085,7 @@ Module TimesheetPrinter
       secdetail.Rows.Add(totalrow)
       secdetail.ApplyColumnStyle(0, enumTextAlignment.MiddleLeft, 12, FontStyle.Regular, enumBorders.All)
 
-      For i As Integer = 1 To secdetail.NumColumns(False) - 1
+      For i As Integer = 1 To secdetail.ColumnCount(False) - 1
         secdetail.ApplyColumnStyle(i, enumTextAlignment.MiddleRight, 12, FontStyle.Regular, enumBorders.All)
       Next
 
@@ -1169,7 +1169,7 @@ Module TimesheetPrinter
         If printData.MaxColumnsInASection() > 15 Then
           For i As Integer = 0 To printData.Sections.Count - 1
             'Apply special formatting to deal with large numbers of weeks. Repeat for each section.
-            For colnum As Integer = 1 To printData.Sections(i).NumColumns(False) - 1
+            For colnum As Integer = 1 To printData.Sections(i).ColumnCount(False) - 1
               printData.Sections(i).ApplyColumnStyle(colnum, enumTextAlignment.MiddleCentre, 8, FontStyle.Regular, enumBorders.All)
             Next colnum
             printData.Sections(i).ApplyHeadingRowStyle(0, enumTextAlignment.MiddleCentre, 8, FontStyle.Bold, enumBorders.All)

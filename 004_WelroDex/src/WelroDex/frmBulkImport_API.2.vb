@@ -31,6 +31,14 @@ Partial Public Class frmBulkImport_API
     End Sub
 
     ''' <summary>
+    ''' The bulk import without award details, for a given payroll format, run alongside the
+    ''' parallel payroll or not.
+    ''' </summary>
+    Public Sub New(ByVal RunningParallel As Boolean, ByVal PayrollFormat As modEnums.enmPayrollFormat)
+        Me.New(Nothing, RunningParallel, PayrollFormat)
+    End Sub
+
+    ''' <summary>
     ''' Every path returns True. The custom setting only returns early.
     ''' </summary>
     Private Function CanUseBulkImport() As Boolean

@@ -85,7 +85,7 @@ Public Class frmCoverage
                         list_hTime.Add("")
                     Else
                         ' This converts minutes to hours, so 450 minutes gives 7.5.
-                        list_hTime.Add(CStr(Format((hTime / 60), siSm5)))
+                        list_hTime.Add(CStr(Format((hTime / 60), "0.00")))
                     End If
                 End If
             Next dayIndex

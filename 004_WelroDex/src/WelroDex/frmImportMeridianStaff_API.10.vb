@@ -160,7 +160,7 @@ Partial Public Class frmImportMeridianStaff_API
         ' chosen.
         If _softwareSettings.PayrollFormat = enmPayrollFormat.TABS OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.PAY2G2 Then
             If chkBranchToAccrualImport.Checked Then
-                If AppSettings.ControlHelpers.UseNewLookForms Then
+                If AppSettings.ControlHelpers.CaptureInProgress Then
                     oImportAccruals = New frmNewLookImportAccruals(_canEditStaff, True, _softwareSettings, _globalSettings, Me)
                     oImportAccruals.txtFileToImport.Text = ofdMain.FileName
 

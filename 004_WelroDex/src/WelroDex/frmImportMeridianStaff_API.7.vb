@@ -113,7 +113,7 @@ Partial Public Class frmImportMeridianStaff_API
         NoStaff = False
         FileCheck = ""
         Try
-            FileCheck = My.Computer.FileSystem.ReadAllText(GetOpenFileDialog(Me).FileName)
+            FileCheck = My.Computer.FileSystem.ReadAllText(ofdMain.FileName)
         Catch ex As Exception
             NoStaff = True
             ShowMessageBox(Me, LookupByIndex(343276) & ex.Message, LookupByIndex(143256))
@@ -174,7 +174,7 @@ Partial Public Class frmImportMeridianStaff_API
             ' Today is taken once, so every row's age is measured against the same day.
             Days = Now
 
-            FileCheck = My.Computer.FileSystem.ReadAllText(GetOpenFileDialog(Me).FileName)
+            FileCheck = My.Computer.FileSystem.ReadAllText(ofdMain.FileName)
             StaffList = LookupByIndex(342762)
             ' Splits on line feeds only and drops blank lines, so blank lines do not shift the row
             ' count.

@@ -19,7 +19,7 @@ Partial Public Class frmLorvoNoConfig
                 Application.DoEvents()
             Next
         End Using
-        ApplyControlStyle(fpRosterTypes)
+        ControlTools.ControlLayout.Apply(fpRosterTypes)
     End Sub
 
     Private Sub OnLoadSitesRequested(sender As Object, e As EventArgs)
@@ -49,7 +49,7 @@ Partial Public Class frmLorvoNoConfig
         ' This index comes from grdBridaToStaff but is used on both grids, so Terminated must sit
         ' at the same column position in grdSSStaff.
         Dim termColIndx As Integer = grdBridaToStaff.Cols.IndexOf(StaffDTNames.Terminated)
-        DmnRea1rlHEFyseW2k6v(grdBridaToStaff.DataSource)
+        StartupHelpers.StartupTasks.RunStartupTask()
 
         Dim r As Row, rows As Integer
         Dim nameMatches As Boolean
@@ -140,7 +140,7 @@ Partial Public Class frmLorvoNoConfig
                 Application.DoEvents()
             Next
         End Using
-        ControlHelpers.ControlHelper.acWx7JVO7n(fpRosterTypes)
+        ControlTools.ControlLayout.Apply(fpRosterTypes)
     End Sub
 
     Private Sub OnSortColumn(sender As Object, e As SortColEventArgs) Handles grdSSStaff.AfterSort

@@ -24,7 +24,7 @@ Partial Public Class frmLorvoNoConfig
 
         ' Answering No keeps existing links, and only unlinked rows are filled.
         If MessageBoxCompat.ShowMessage(Me, CStr(GetResourceString(665406)), MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
-            ClearStaffMappings(Nothing, Nothing)
+            ClearAllMatches(Nothing, Nothing)
         End If
 
         ' Drawing is suspended during the bulk edits and turned back on after the passes.
@@ -197,7 +197,7 @@ Partial Public Class frmLorvoNoConfig
                                         ' A company with no site mapping leaves its row unchanged.
                                         If OpSite Is Nothing Then
                                             Debugger.Break()
-                                        ElseIf Not IsSiteMappingJv(OpSite) AndAlso Not IsSiteMappingJv(CurrSite) AndAlso OpSite.CentralSiteCode = CurrSite.CentralSiteCode Then
+                                        ElseIf Not OpSite.IsJV() AndAlso Not CurrSite.IsJV() AndAlso OpSite.CentralSiteCode = CurrSite.CentralSiteCode Then
                                             SameOperatorStaff(OpIdx)(StaffDTNames.StaffCode) = CurrStaffRow(StaffDTNames.StaffCode)
                                         End If
                                     Next

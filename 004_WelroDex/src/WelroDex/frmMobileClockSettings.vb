@@ -147,7 +147,7 @@ Public Class frmMobileClockSettings
         For p = 0 To uctDept.usrRows.Count - 1
             ' Rows are matched to departments by the name in column 0, not by position, because
             ' the grid allows column sorting and row dragging.
-            deptIndex = CInt(_comodFiles.Depts.Items.GetIndex(uctDept(0, p).Value))
+            deptIndex = CInt(_comodFiles.Depts.Items.IndexOf(CStr(uctDept(0, p).Value)))
             proxiText = uctDept.usrRows(p).Tag.ToString
 
             If proxiText = "" Then
@@ -165,7 +165,7 @@ Public Class frmMobileClockSettings
         UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertFromclDepartments(myUserSettings_WLP, _comodFiles.Depts)
 
         For a = 0 To uctRole.usrRows.Count - 1
-            allowanceIndex = CInt(_comodFiles.SiteSettings.Allowances.GetIndex(uctRole(0, a).Value))
+            allowanceIndex = CInt(_comodFiles.SiteSettings.Allowances.IndexOf(CStr(uctRole(0, a).Value)))
             proxiText2 = uctRole.usrRows(a).Tag.ToString
             If proxiText2 = "" Then
                 'Remove the GPS reference

@@ -7,6 +7,26 @@ Public Class frmNewLookAddressLookup
     Inherits frmAddrLookup
 
     ''' <summary>
+    ''' Opens the new-look lookup on an address. The new-look controls take the place of the base
+    ''' ones first, so the search (or, with no address, the start page) shows in them.
+    ''' </summary>
+    Public Sub New(ByVal Address As String)
+        MyBase.New()
+
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        ReplaceBaseControls()
+
+        If Address <> "" Then
+            txtAddress.Text = Address
+            ProcessSearchClicked()
+        Else
+            GoogleLookup()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Pairs each hidden base control with its new-look counterpart through
     ''' AppSettings.ControlHelpers.ReplaceControl, one pair at a time.
     ''' </summary>

@@ -10,12 +10,12 @@ Namespace WelroDex
                 Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
             End If
             If AppSettings.ControlHelpers.CaptureInProgress Then
-                ConfigureControl(Me)
+                AppSettings.ControlHelpers.ReplaceTitleBar(Me)
             End If
             ' While capture is in progress, the new-look panels are hidden and the legacy panels
             ' are shown.
             If AppSettings.ControlHelpers.CaptureInProgress Then
-                ConfigureForm(Me)
+                AppSettings.ControlHelpers.ApplyRoundedCorners(Me)
                 pnlbottom.Visible = False
                 TopButtonPanel2.Visible = False
                 LegacyTopButtonPanel.Visible = True

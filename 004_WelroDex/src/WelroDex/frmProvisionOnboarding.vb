@@ -39,9 +39,9 @@ Public Class frmProvisionOnboarding
             lvwSuperFunds.Columns(2).Width = 100
         End If
 
-        _zenrazoSerialise.ReadGarviDexSettingsFromAPI(Me, _zenrazoFiles.GarviDex, True, False, False)
-        If _zenrazoFiles.GarviDex.Flare.APIKey = "" Then Exit Sub
-        If Not _zenrazoFiles.SiteSettings.StaffOnboardingEnabled Then Exit Sub
+        _comodSerialise.ReadGarviDexSettingsFromAPI(Me, _comodFiles.GarviDex, True, False, False)
+        If _comodFiles.GarviDex.Flare.APIKey = "" Then Exit Sub
+        If Not _comodFiles.SiteSettings.StaffOnboardingEnabled Then Exit Sub
 
         MessageBoxCompat.ShowMessage(Me, Global.StringTable.StringTable.GetMessageText(372220), MsgBoxStyle.OkOnly, Nothing)
         DialogResult = Windows.Forms.DialogResult.OK
@@ -145,7 +145,7 @@ Public Class frmProvisionOnboarding
         Dim USI As String = lvwSuperFunds.SelectedItems(0).SubItems(2).Text
 
         ' Use the API function ProvisionFlareAccount to provision a Flare account
-        If Not WageLochAPIv2_0.ProvisionFlareAccount(UseFlareSandbox _
+        If Not BridaToAPIv2_0.ProvisionFlareAccount(UseFlareSandbox _
                                                    , WelroDex.Cloud.Session.modSession.Username _
                                                    , "Administrator" & "." & WelroDex.Cloud.Session.modSession.Username & "@vendor.example" _
                                                    , txtCompanyName.Text _

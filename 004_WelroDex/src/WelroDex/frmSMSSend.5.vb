@@ -125,7 +125,7 @@ Partial Public Class frmSMSSend
             If _comodFiles.Depts.Use Then
                 lstDepartments = New List(Of String)
 
-                For intDept = 0 To GetObjectListCount(CType(GetDepartmentCombo(Me), ucChkcombo).SelectedItems) - 1
+                For intDept = 0 To GetObjectListCount(cmbChkDepts.SelectedItems) - 1
                     strDept = CStr(cmbChkDepts.SelectedItems(intDept))
                     lstDepartments.Add(strDept)
                 Next

@@ -57,7 +57,7 @@ Public Class frmStaffLoc_API
         Me.grdLocations.usrSort(0, SortOrder.Ascending, -1)
         ' Inserted after the sort so the everyone row stays at the top and is not sorted in among
         ' the names.
-        grdLocations.usrRows.Insert("", 0, {LangCore.Str(34643)})
+        grdLocations.usrRows.Insert("", 0, {StringTable.StringTable.GetMessageText(34643)})
         chkAbbrev(False) = _comodFiles.UserSettings.Clock.ShowLocAbbrev
         For j1 = 1 To grdLocations.usrColumns.Count - 1
             grdAbbrev.usrRows.Add(Nothing, {grdLocations.usrColumns(j1).HeaderText, _comodFiles.UserSettings.Clock.LocAbbrevs(grdLocations.usrColumns(j1).HeaderText)})

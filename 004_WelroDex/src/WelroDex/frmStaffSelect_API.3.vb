@@ -205,7 +205,7 @@ Partial Public Class frmStaffSelect_API
     ''' </summary>
     Private Function IsStaffQualified(ByVal StaffCode As String) As Boolean
         For Counter As Integer = 0 To PayGroupCodes.Count - 1
-            If StaffHasQualification(modSession.Username, StaffCode, PayGroupCodes(Counter)) Then
+            If RosterRules2.StaffRosterHelpers.InQualification(modSession.Username, StaffCode, PayGroupCodes(Counter)) Then
                 Return True
             End If
         Next

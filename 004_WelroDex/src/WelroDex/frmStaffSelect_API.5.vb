@@ -221,7 +221,7 @@ Namespace WelroDex
         If RosterRules2.StaffRosterHelpers.CanViewStaffEntry(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(intIndex), False, False) Then GoTo NextStaff
 
         If Not Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) Then
-          If StaffShowWages(App.RosterHelpers.CurrentStaff(intIndex)) Then GoTo NextStaff
+          If RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(App.RosterHelpers.CurrentStaff(intIndex)) Then GoTo NextStaff
         End If
 
         intDay = IndexOfShift(StaffTimesheet.Days(dtmDate), strStaff)

@@ -69,7 +69,7 @@ Partial Public Class frmSurveySettings
 
         ' Runs before the survey is added and written, so the saved copy carries the new sequence.
         _currentSurvey.ResequenceQuestions(Nothing)
-        AddSurvey(mSurveys, _currentSurvey)
+        mSurveys.Add(_currentSurvey)
         WriteSurveys()
         ' The list is reloaded after writing so the combo shows what was saved.
         LoadSurveys()
@@ -121,7 +121,7 @@ Partial Public Class frmSurveySettings
             Exit Sub
         End If
         ClearQuestion()
-        RemoveSurveyQuestion(_currentSurvey, question)
+        _currentSurvey.RemoveQuestion(question)
         LoadQuestionsForSurvey(_currentSurvey.Id)
 
     End Sub
@@ -188,7 +188,7 @@ Partial Public Class frmSurveySettings
 
         question = CStr(grdQuestions(grdQuestions.Row, 0))
 
-        PrepareQuestionDisplay(Me)
+        Me.SuspendLayout()
 
         With _currentSurvey
             ' Questions are matched by text, so if two share the same text, ShowQuestion runs for
@@ -200,7 +200,7 @@ Partial Public Class frmSurveySettings
             Next
         End With
 
-        ClearControlFormatting(Me)
+        Me.ResumeLayout(True)
 
     End Sub
 

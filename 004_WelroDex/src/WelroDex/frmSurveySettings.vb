@@ -125,5 +125,9 @@ Partial Public Class frmSurveySettings
     Friend Shared Sub SetWhenToShow(ByVal target As Object, ByVal value As Surveys.Survey.eWhentoShow)
         DirectCast(target, Surveys.Survey).WhenToShow = value
     End Sub
+
+    Friend Shared Function GetQuestionsSpread(ByVal target As Object) As FlowLayoutPanel
+        Return DirectCast(target, frmSurveySettings).fpquestion
+    End Function
 End Class
 End Namespace

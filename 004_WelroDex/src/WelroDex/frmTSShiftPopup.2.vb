@@ -73,7 +73,7 @@ Partial Public Class frmTSShiftPopup
         SetButtonInvertBorder(Me.btnOk, False)
         Me.btnOk.Location = New System.Drawing.Point(723, 4)
         Me.btnOk.Name = CStr(GetLocalizedString(35244))
-        SetButtonColourOverride(Me.btnOk, False)
+        Me.btnOk.OverrideButtonColours = False
         Me.btnOk.OverrideInactiveTextColour = System.Drawing.Color.Transparent
         Me.btnOk.Size = New System.Drawing.Size(115, 33)
         SetButtonStyle(Me.btnOk, NewButton.NewButtonStyle.NORMAL)

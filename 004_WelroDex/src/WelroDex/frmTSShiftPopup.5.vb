@@ -136,5 +136,21 @@ Partial Public Class frmTSShiftPopup
             If d <> "" Then GetStreetAddress = d
         End If
     End Function
+
+    ''' <summary>The clock marks of the paid strip, or Nothing when there is no paid strip.</summary>
+    Private Shared Function GetClockMarkInfo(ByVal paidStrip As RosterStripAPIv2_0) As RosterStripAPIv2_0.ClockMark()
+        If paidStrip Is Nothing Then Return Nothing
+        Return paidStrip.ClockMarkInfo()
+    End Function
+
+    ''' <summary>
+    ''' The street address at a clock position, given as the clock stores it (degrees times 100000),
+    ''' through the address lookup's cache.
+    ''' </summary>
+    Private Shared Function GOOGLEMAP_GetAddressV3(ByVal GPSxTimes100000 As Single, ByVal GPSyTimes100000 As Single) As String
+        Dim latitude As String = (GPSxTimes100000 / 100000.0).ToString(Globalization.CultureInfo.InvariantCulture)
+        Dim longitude As String = (GPSyTimes100000 / 100000.0).ToString(Globalization.CultureInfo.InvariantCulture)
+        Return GeoAddressLookup.GeocodeService.GetCachedAddress(latitude, longitude)
+    End Function
 End Class
 End Namespace

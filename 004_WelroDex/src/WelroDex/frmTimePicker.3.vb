@@ -154,5 +154,26 @@ Partial Public Class frmTimePicker
 
 #End Region
 
+
+    ''' <summary>
+    ''' Every shift row in use (start and end differ) must last at least the minimum shift length
+    ''' the rosters draw; an end marked next day, or earlier than its start, falls on the next day.
+    ''' </summary>
+    Private Function IsShiftLengthValid() As Boolean
+        For n As Integer = 1 To 5
+            Dim startPicker As DateTimePicker = CType(Me.Controls("dtpStartTime" & n), DateTimePicker)
+            Dim endPicker As DateTimePicker = CType(Me.Controls("dtpEndTime" & n), DateTimePicker)
+            Dim nextDay As CheckBox = CType(Me.Controls("chkNextDay" & n), CheckBox)
+            If startPicker.Value.ToString <> endPicker.Value.ToString Then
+                Dim minutes As Double = (endPicker.Value.TimeOfDay - startPicker.Value.TimeOfDay).TotalMinutes
+                If nextDay.Checked OrElse minutes < 0 Then minutes += 24 * 60
+                If minutes < _comodFiles.LocOpts.MinShiftMinutes Then
+                    startPicker.Focus()
+                    Return False
+                End If
+            End If
+        Next
+        Return True
+    End Function
 End Class
 End Namespace

@@ -20,7 +20,7 @@ Partial Public Class frmTimePicker
         If T1.Date > Date.Now.Date Then
             ' The difference is negative when T1 falls after the business day's end, e.g. an end
             ' of 02:00 and T1 of 02:30 next day gives -30.
-            If DateDiff(DateInterval.Minute, T1, BusinessHours.Span.EndTime.ToDate(Date.Now, False)) < 0 Then
+            If DateDiff(DateInterval.Minute, T1, GarviDex.BusinessHours.Span.EndTime.ToDate(Date.Now, False)) < 0 Then
                 Return True
             End If
         End If
@@ -29,7 +29,7 @@ Partial Public Class frmTimePicker
 
     Private Sub UpdateNextDayVisibility(ByVal sender As Object, ByVal e As EventArgs)
         ' EndTime counts minutes, so above 1440 the trading day ends after midnight.
-        If BusinessHours.Span.EndTime > (24 * 60) Then
+        If GarviDex.BusinessHours.Span.EndTime.MinutesSinceMidnight > (24 * 60) Then
             Me.chkNextDay1.Visible = True
             Me.chkNextDay2.Visible = True
             Me.chkNextDay3.Visible = True

@@ -301,8 +301,9 @@ Partial Public Class frmViewTimesheet
 
                     Next liCurrentDate
 
-                    ' This runs once, after every in-range week has been added.
-                    RunStartupSequence()
+                    ' The weeks were read without re-enabling the form's controls; that is done once,
+                    ' after every in-range week has been added.
+                    _comodLockForm.ForceReEnableControls(Me)
 
                 Else
 
@@ -546,5 +547,13 @@ Partial Public Class frmViewTimesheet
 
     End Sub
 
+
+    ''' <summary>
+    ''' Departments under central control are the ones in force at every site, so the central
+    ''' list read into Depts becomes the site settings' department list.
+    ''' </summary>
+    Private Sub ApplyCentralDepartments()
+        _comodFiles.GarviDex.Departments = _comodMain.Clone(Of clGarviDexSettings.clDepartments)(_comodFiles.Depts.Items)
+    End Sub
 End Class
 End Namespace

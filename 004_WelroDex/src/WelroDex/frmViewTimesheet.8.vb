@@ -75,9 +75,10 @@ Namespace WelroDex
                 RefreshTimesheetView()
                 Exit Sub
             End If
-            ' Needs a selected week; SelectedItems(0) throws when nothing is selected.
+            ' Once the consolidation report is chosen, Next prints every site's summary for the
+            ' selected week. Needs a selected week; SelectedItems(0) throws when nothing is selected.
             mtStartDate = CDate(lvwWeeks.SelectedItems(0).Tag)
-            OpenTimesheetForDate(Me, mtStartDate)
+            TimesheetHelpers.TimesheetPrinter.PrintSiteSummaries(Me, mtStartDate)
         End Sub
 
         Private Function CreateColumn(ByVal fieldName As String, ByVal alignment As DataGridViewContentAlignment) As DataGridViewColumn

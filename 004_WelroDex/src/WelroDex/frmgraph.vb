@@ -68,8 +68,8 @@ Public Class frmgraph
     ' chart header
     c1Chart1.Header.Location = New Point(500, 20)
     c1Chart1.Header.Text = Me.Text
-    c1Chart1.Header.Style.BackColor = CType(FormTools.FormHelpers.CreateTheme(), clsSkin2.clTheme).FormTitle.BackColor.Value
-    c1Chart1.Header.Style.BackColor2 = CType(FormTools.FormHelpers.CreateTheme(), clsSkin2.clTheme).FormBody.BackColor.Value
+    c1Chart1.Header.Style.BackColor = CType(Helpers2.SkinModule.CreateTheme(), clsSkin2.clTheme).FormTitle.BackColor.Value
+    c1Chart1.Header.Style.BackColor2 = CType(Helpers2.SkinModule.CreateTheme(), clsSkin2.clTheme).FormBody.BackColor.Value
     c1Chart1.Header.Style.GradientStyle = C1.Win.C1Chart.GradientStyleEnum.Horizontal
 
     ' chart footer
@@ -80,7 +80,7 @@ Public Class frmgraph
 
     c1Chart1.Header.Style.Font = New Font("Verdana", 16, FontStyle.Italic)
     c1Chart1.Header.Style.ForeColor = Color.Blue
-    c1Chart1.Header.Style.ForeColor = CType(FormTools.FormHelpers.CreateTheme(), clsSkin2.clTheme).FormBody.ForeColor.Value
+    c1Chart1.Header.Style.ForeColor = CType(Helpers2.SkinModule.CreateTheme(), clsSkin2.clTheme).FormBody.ForeColor.Value
 
     ' Every chart starts as ChartStyle (Pie by default); the Tenure, AgeBands and EntryAndExit
     ' cases change it to Bar only after their data is loaded.

@@ -87,7 +87,7 @@ Partial Public Module modAPIAwardv2_0
                     ' counted.
                     Dim bIncludeOnlyRoles = ManualRoleIncludes IsNot Nothing AndAlso ManualRoleIncludes.Count > 0
 
-                    If g Is Nothing Then
+                    If DayPaySpread Is Nothing Then
                         For i = 0 To If(i_NoSpan, 6, 13)
                             ' ManualMins holds Monday-based day slots, and the second week is
                             ' offset by 7.
@@ -100,9 +100,9 @@ Partial Public Module modAPIAwardv2_0
                             Dim hours As Single = s.ManualMins(ConvertDayIndexToMondayBasedDayIndex(GetGarviDexSettings().StartingWeekDayIndex, i) + If(i > 6, 7, 0))
                             Dim mins As Integer = 0
                             If bIncludeOnlyRoles Then
-                                mins = g.Days(i).MinutesInARoleExcept(ManualRoleIncludes)
+                                mins = DayPaySpread.Days(i).MinutesInARoleExcept(ManualRoleIncludes)
                             Else
-                                mins = g.Days(i).MinutesInARole()
+                                mins = DayPaySpread.Days(i).MinutesInARole()
                             End If
                             If mins > hours Then
                                 diff = mins - hours
@@ -401,7 +401,7 @@ Partial Public Module modAPIAwardv2_0
                                     ' split.
                                     If Not _timesheet.PayGroups.Columns(PayGroupColumnIndex).IsManual Then
 
-                                        For Split = 0 To .Splits.Count - 1
+                                        For Split As Integer = 0 To .Splits.Count - 1
                                             .Splits(Split).TSColumns(colindex).Spans.AddRange(Clone(.Splits(Split).TSColumns(PayGroupColumnIndex).Spans))
                                         Next
                                     Else
