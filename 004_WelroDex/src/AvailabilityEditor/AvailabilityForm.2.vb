@@ -150,7 +150,7 @@ Partial Friend Class AvailabilityForm
 
     Private Sub OnFormLoad(sender As System.Object, e As System.EventArgs)
 
-        If Not _radAll.Checked Then Exit Sub
+        If Not _radNotAtAll.Checked Then Exit Sub
 
         UpdateButtonColours()
         _radOnly.Text = StringTable.StringTable.GetMessageText(678386)

@@ -181,8 +181,8 @@ Partial Class AvailabilityForm
 
         _dataSource = New DaySelection.DaySelectionForm(Me,
                                                         lnDay,
-                                                        dtpCopyEffectiveFrom.Value,
-                                                        dtpCopyEffectiveTo.Value)
+                                                        dteStart.Value,
+                                                        dteEnd.Value)
 
         _dataSource.ShowDialog(Me)
 

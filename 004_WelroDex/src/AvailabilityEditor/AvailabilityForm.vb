@@ -117,7 +117,7 @@ Partial Friend Class AvailabilityForm
 
             Me.cboStaff.SelectByKey(sDefaultStaffKey, True, False)
             CType(GetTypeComboBox(Me), System.Windows.Forms.ComboBox).SelectedIndex = 0
-            Me.rdoNotAtAll.Checked = True
+            Me._radNotAtAll.Checked = True
         End If
 
         UpdateButtonColours()
@@ -137,7 +137,7 @@ Partial Friend Class AvailabilityForm
 
         iHigh = Me.tbcDays.TabCount - 1
         For iWeekdayNumber = 0 To iHigh
-            oAvail = _availabilityDays.GetDay(iWeekdayNumber)
+            oAvail = _availabilityDays(iWeekdayNumber)
             If oAvail.AvailabilityType = modEnums.enmAvailTypes.BETWEEN OrElse oAvail.AvailabilityType = modEnums.enmAvailTypes.OUTSIDE Then
                 ' Equal start and end times pass this check. The first day with a reversed span
                 ' stops the save, and nothing is sent back.

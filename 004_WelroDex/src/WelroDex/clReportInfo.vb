@@ -77,8 +77,7 @@ Public Class clReportInfo
 
 
 	''' <summary>
-	''' WizardSteps is never created in this class, so callers must assign a list before the first
-	''' call.
+	''' WizardSteps is created by the constructor that takes the report's id.
 	''' </summary>
 	Public Function AddWizardStep(ThisStep As clWizardStep) As Integer
 		WizardSteps.Add(ThisStep)

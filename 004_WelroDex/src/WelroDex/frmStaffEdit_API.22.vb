@@ -127,5 +127,14 @@ Partial Public Class frmStaffEdit_API
     Private Sub api(ByVal sender As Object, ByVal e As Object)
     End Sub
 
+
+    ''' <summary>
+    ''' A tab page added back after the form was skinned (a pay group change re-adds the accruals
+    ''' tab) takes the form's skin like the tabs that were there when it opened; the form keeps
+    ''' its size and place.
+    ''' </summary>
+    Private Sub InvokeHelperAction()
+        Helpers2.SkinModule.SkinFormAndFitScreen(Me, False)
+    End Sub
 End Class
 End Namespace

@@ -180,8 +180,7 @@ Partial Public Class frmStaffEdit_API
             End If
         End If
 
-        ' The tab is only shown when it has rows, and the helper action runs only when the tab is
-        ' newly added.
+        ' The tab is only shown when it has rows, and it is skinned only when it is newly added.
         If lvwAccruals.Items.Count > 0 Then
             If tbcMain.TabPages.Contains(tabAccruals) = False Then
                 tbcMain.TabPages.Add(tabAccruals)

@@ -246,5 +246,22 @@ Partial Public Module modAPIAccrualv2_0
     Friend Function GetListCount(ByVal target As Object) As Integer
         Return DirectCast(target, APIUnorderedUniqueList(Of String)).Count
     End Function
+
+    Friend Function GetListItem(ByVal target As Object, ByVal index As Integer) As Object
+        Return DirectCast(target, APIUnorderedUniqueList(Of String))(index)
+    End Function
+
+    Friend Function GetAdjustmentCount(ByVal target As List(Of clSubmitted.clAPIAccrual)) As Integer
+        Return target.Count
+    End Function
+
+    Friend Function GetRoleMinutes2(ByVal target As clSubmitted.clDay, ByVal roleName As String, ByVal includeRolesInOT As Boolean) As Integer
+        Return target.RoleMinutes(roleName, includeRolesInOT)
+    End Function
+
+    ''' <summary>The unit word of the basis, which leads the comment of a role accrual.</summary>
+    Friend Function GetBasisText(ByVal accrualBasis As ObsaTo.Core.AccrualBasis) As String
+        Return GetDaysHoursWeeksText(accrualBasis)
+    End Function
 End Module
 End Namespace

@@ -301,14 +301,14 @@ Partial Public Module modAPIAwardv2_0
                     ' Only the first split of each day is processed with this flag set to True.
                     Dim TempSplitIndex As Boolean = True
                     For splitCount As Integer = 0 To (currentDay.Shift.Splits.Count - 1)
-                        ProcessOTLeave(MondayDate, staffItem, cg, currentDay.Shift.Splits(splitCount), MondayDate.AddDays(dayCount), TempSplitIndex, cca)
+                        SetWeeklyShiftRate(MondayDate, staffItem, cg, currentDay.Shift.Splits(splitCount), MondayDate.AddDays(dayCount), TempSplitIndex, cca)
                         TempSplitIndex = False
                     Next
                 End If
                 currentDay = Nothing
             Next
             ' Adjustment rates are applied only after every split of all 14 days has gone through
-            ' ProcessOTLeave.
+            ' SetWeeklyShiftRate.
             ApplyAdjustmentRates(staffItem, cg, Adjustments, MondayDate, row, RoleName, cca)
         End Sub
     End Class

@@ -288,6 +288,19 @@ Namespace WelroDex.AwardUtilsv2_0
             Private rawMinutes As List(Of RawMinute)
 
             ''' <summary>
+            ''' A shift opened on its first split: the whole-shift span starts as a copy of that
+            ''' split's times.
+            ''' </summary>
+            Public Sub New(ByVal Split As Core.Timesheet.Split)
+                ContainedSplits = New List(Of ContainedSplit)
+                EntireShift = New Core.Timesheet.Split
+                EntireShift.StartTime = Split.StartTime
+                EntireShift.EndTime = Split.EndTime
+                rawMinutes = New List(Of RawMinute)
+                AddMinutes(Split, False)
+            End Sub
+
+            ''' <summary>
             ''' Only the times move; the minute totals are left as they are.
             ''' </summary>
             Public Sub MoveToPreviousDay()

@@ -27,12 +27,12 @@ Partial Public Module modAPIAwardv2_0
             For a As Integer = 0 To 1
 
                 ' A week with no counted days leaves its Weights and Ratios untouched.
-                If AverageSplits.WeekDays(a) <= 0 Then Continue For
+                If AverageSplits.HeadCounts(a) <= 0 Then Continue For
 
                 ' Math.Round to two digits rounds midpoints to even by default. The fortnight
                 ' share above goes through RoundToDigits instead.
-                AverageSplits.Weights(a) = Round(ToDivide / AverageSplits.WeekDays(a), 2)
-                AverageSplits.Ratios(a) = ToDivide - (AverageSplits.Weights(a) * (AverageSplits.WeekDays(a) - 1))
+                AverageSplits.Weights(a) = Round(ToDivide / AverageSplits.HeadCounts(a), 2)
+                AverageSplits.Ratios(a) = ToDivide - (AverageSplits.Weights(a) * (AverageSplits.HeadCounts(a) - 1))
 
             Next
 

@@ -17,6 +17,14 @@ Partial Public Module modAPIAwardv2_0
         Partial Private Class DayAllocationState
             Public AfterMinutes As Integer
 
+            ''' <summary>
+            ''' A Saturday, Sunday or public-holiday day: neither the per-pay nor the per-week
+            ''' setting of the allocation applies to it.
+            ''' </summary>
+            Public Sub New(ByVal alloc_day As AllocDay)
+                Me.New(alloc_day, False, False)
+            End Sub
+
             Public Sub New(ByVal alloc_day As AllocDay, ByVal bCritEnabled As Boolean, ByVal bLocked As Boolean)
                 CritTime = New Time
                 CritEnabled = True

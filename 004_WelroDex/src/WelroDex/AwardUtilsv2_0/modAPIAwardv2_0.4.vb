@@ -108,7 +108,7 @@ Namespace WelroDex.AwardUtilsv2_0
 				Dim dailyShifts As New modAPIAwardDailyShiftv2_0.DailyShiftList(GetGarviDexSettings().BusinessHours.Span, GetGarviDexSettings().SplitBreakDifferential, dateSunday, _timesheet.PayGroups, rCollated, prevSplits, False, bWeeklyAward, naExceptionRoles)
 
 				If _timesheet.PayGroups.UseLegacyPHRules Then
-					SplitShiftsByShiftedPartWindowsLegacy(rCollated, dailyShifts, dateSunday, pastTimesheets, bWrapOverMidnight, phParts, bWeeklyAward)
+					PublicHolidaySplitter(rCollated, dailyShifts, dateSunday, pastTimesheets, bWrapOverMidnight, phParts, bWeeklyAward)
 				Else
 					SplitShiftsByShiftedPartWindows(rCollated, dailyShifts, dateSunday, pastTimesheets, bWrapOverMidnight, phParts, bWeeklyAward)
 				End If

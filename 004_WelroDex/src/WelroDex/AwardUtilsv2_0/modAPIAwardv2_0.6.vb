@@ -189,7 +189,7 @@ Namespace WelroDex.AwardUtilsv2_0
                         ' the starting total, so the limit is judged over the whole cycle.
                         If weeklyRow2W IsNot Nothing Then
                             For i = 0 To 13
-                                sumMins += weeklyRow2W.Days(i).TotalMinutes(roleNamesThatCount2Wk)
+                                sumMins += weeklyRow2W.Days(i).TotalMinutes(roleNamesThatCount2Wk, False)
                             Next
                         End If
                         For i = 0 To 13
@@ -221,7 +221,7 @@ Namespace WelroDex.AwardUtilsv2_0
                         ' Same carry-in as the 2-week limit, taken from the 4-week row.
                         If weeklyRow4W IsNot Nothing Then
                             For i = 0 To 13
-                                sumMins += weeklyRow4W.Days(i).TotalMinutes(roleNamesThatCount4Wk)
+                                sumMins += weeklyRow4W.Days(i).TotalMinutes(roleNamesThatCount4Wk, False)
                             Next
                         End If
                         For i = 0 To 13
@@ -250,7 +250,7 @@ Namespace WelroDex.AwardUtilsv2_0
                         ' Same carry-in as the 2-week limit, taken from the 8-week row.
                         If weeklyRow8W IsNot Nothing Then
                             For i = 0 To 13
-                                sumMins += weeklyRow8W.Days(i).TotalMinutes(roleNamesThatCount8Wk)
+                                sumMins += weeklyRow8W.Days(i).TotalMinutes(roleNamesThatCount8Wk, False)
                             Next
                         End If
                         For i = 0 To 13
@@ -270,7 +270,7 @@ Namespace WelroDex.AwardUtilsv2_0
                     ' Carry-in comes from the tail of the 2-week row. Example: with index 3, days
                     ' 9 to 13 are summed and count against days 0 to 2 of this row.
                     For iday = 6 + grp.OT.CalcOTFromDayIndex To 13
-                        sumMins += cr2w.Days(iday).TotalMinutes(roleNamesThatCount)
+                        sumMins += cr2w.Days(iday).TotalMinutes(roleNamesThatCount, False)
                     Next
                 End If
                 ' Days before the index are judged against the carried-in total and the first-week

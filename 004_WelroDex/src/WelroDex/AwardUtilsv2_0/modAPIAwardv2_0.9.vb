@@ -578,7 +578,7 @@ Namespace WelroDex.AwardUtilsv2_0
                 If Allocation.DayBuckets(DayIndex) > 0 Then
                     Allocation.Head += 1
                     Allocation.Tail = DayIndex
-                    Allocation.Counts(ColumnIndex) += 1
+                    Allocation.HeadCounts(ColumnIndex) += 1
                     Allocation.TailCounts(ColumnIndex) = DayIndex
                 End If
 
