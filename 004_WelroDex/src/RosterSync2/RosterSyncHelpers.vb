@@ -191,7 +191,7 @@ Module RosterSyncHelpers
             Application.DoEvents()
 
             Dim weekStart As Date = startDate
-            Dim api As New SimpleSalonAPI.clSimpleSalonAPI(config, False)
+            Dim api As New LorvoNo.SimpleSalonAPI.clSimpleSalonAPI(config, False)
             Dim apiError As SSError = Nothing
             Dim operatorsByCompany As SortedList(Of String, SSoperators) = api.getOperators(mapping.SiteCompanyID, apiError, False)
             ' If no operators come back, nothing is loaded and no error is added, so an empty list

@@ -33,6 +33,14 @@ Namespace WelroDex.Localization
     End Class
 End Namespace
 
+Namespace WelroDex
+    Friend NotInheritable Class WLStrings
+        Friend Shared Function Read(ByVal index As Integer) As String
+            Return Global.StringTable.StringTable.GetMessageText(index)
+        End Function
+    End Class
+End Namespace
+
 Namespace Generated
     Friend Module ModuleTokenResolver
         Friend Function GetTypeHandleByToken(ByVal token As Integer) As RuntimeTypeHandle

@@ -14,6 +14,14 @@ Public Class clBatches
         End Get
     End Property
 
+    ''' <summary>Adds the pay groups of the batch BatchName.</summary>
+    Public Overloads Sub Add(ByVal BatchName As String, ByVal Groups As clGroups)
+        Dim Detail As New clDetail
+        Detail.Batch = BatchName
+        Detail.Groups = Groups
+        MyBase.Add(Detail)
+    End Sub
+
     Public Function GetPayGroup(ByVal BatchName As String) As clGroups
         Dim PayGroup As clGroups
         Dim x As Integer

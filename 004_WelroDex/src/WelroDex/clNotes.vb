@@ -37,7 +37,7 @@ Public Class clNotes
     ''' Returns the new entry already in the list. Names and Departments stay Nothing until the
     ''' caller sets them.
     ''' </summary>
-    Public Function Add() As Entry
+    Public Overloads Function Add() As Entry
         Dim n As New Entry
         MyBase.Add(n)
         Return n

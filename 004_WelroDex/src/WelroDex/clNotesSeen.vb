@@ -60,7 +60,7 @@ Public Class clNotesSeen
         Public StaffCode As String
         Public SeenDate As Date
     End Class
-    Public Function Add() As Entry
+    Public Overloads Function Add() As Entry
         Dim n As New Entry
         MyBase.Add(n)
         Return n

@@ -155,12 +155,12 @@ Partial Public Class clSubmitted
         End Function
         Public Sub FixInvalidDepartments(ByVal stfUse As clStaff)
             Dim AllowedSites As List(Of String)
-            ' The payroll bureau of a centralised payroll, and the "All" department option, keep
+            ' The payroll bureau of a centralised payroll, and a setup without departments, keep
             ' departments unchanged.
             If (_comodFiles.GarviDex.CentralisedPayrollBureau) Then
                 If (_comodFiles.GarviDex.ThisLocationIsPayrollBureau) Then Exit Sub
             End If
-            If (_comodFiles.GarviDex.DepartmentOption = enumDepartmentOption.All) Then Exit Sub
+            If (_comodFiles.GarviDex.DepartmentOption = enmDeptOptions.NO_DEPARTMENTS) Then Exit Sub
             AllowedSites = Global.RosterRules2.StaffRosterHelpers.GetStaffDepartments(WelroDex.Cloud.Session.modSession.Username, StaffCode)
             For dayIdx As Integer = 0 To 13
                 For SplitIdx As Integer = 0 To Days(dayIdx).PaidSplits.Count - 1

@@ -102,8 +102,8 @@ Public Class frmAdminClockEdit
 
             'Load in all staff that can be clocked
             For intStaff = 0 To App.RosterHelpers.CurrentStaff.Count - 1
-                ' Excludes terminated staff, the signed-in user's own entry, and staff the parent
-                ' form reports as already clocked.
+                ' Excludes terminated staff, staff hidden on this site's clock list, and staff the
+                ' parent form reports as already clocked.
                 If Not App.RosterHelpers.CurrentStaff(intStaff).IsTerminated Then
                     If Not RosterRules2.StaffRosterHelpers.IsHiddenOnClockList(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(intStaff)) Then
                         If Not frmAdminClock.ExtAlreadyClocked(App.RosterHelpers.CurrentStaff(intStaff).Code) Then

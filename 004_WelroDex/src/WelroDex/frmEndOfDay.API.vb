@@ -554,5 +554,29 @@ HookEvents:
     Friend Shared Sub SetSelectedComboItem(ByVal combo As Object, ByVal item As Object)
         DirectCast(combo, ComboBox).SelectedItem = item
     End Sub
+
+    ''' <summary>
+    ''' The site switch with its access check: the same check the site combo's handler runs under
+    ''' App.RosterHelpers.CheckUserSiteAccess when it puts the previous site back.
+    ''' </summary>
+    Friend Shared Function CanAccessForm(ByVal frm As Form, ByVal SiteName As String, ByVal Access As clAccess) As Boolean
+        Return App.RosterHelpers.CheckUserSiteAccess(frm, SiteName, Access)
+    End Function
+
+    ' RunPendingUpdate, RefreshRosterView and LoadEndOfDay stand, like
+    ' StartupHelpers.StartupTasks.RunStartupTask, for a statement the first commit left out, and
+    ' do nothing. In the same slots (a failed ConfirmDay check, the clocked-in and submitted
+    ' checks, after the site switch) this form and frmEndOfDay_API_Faster call RunStartupTask,
+    ' RunPendingUpdate or RunStaticAction, one form the one where the other has the other;
+    ' RefreshRosterView follows Close where that form has CompleteDayChange, and that form's name
+    ' search handler has no step after RefreshMe, where LoadEndOfDay stands here.
+    Private Sub RunPendingUpdate()
+    End Sub
+
+    Private Sub RefreshRosterView()
+    End Sub
+
+    Private Sub LoadEndOfDay()
+    End Sub
 End Class
 End Namespace

@@ -60,7 +60,7 @@ Partial Public Class frmEndOfDay_API
 
                 ' No is the default button, so pressing Enter abandons the confirmation.
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & If(_finalisingAllDays, Format(mtDay, ""), "") & "", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.No Then
-                    StartupHelpers.StartupTasks.RunStartupTask()
+                    RunPendingUpdate()
                     Return False
                 End If
 
@@ -98,7 +98,7 @@ Partial Public Class frmEndOfDay_API
                         If _comodFiles.GarviDex.UseCostCentres AndAlso _comodFiles.GarviDex.ForceSalesByCostCentre Then
 
                             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.No Then
-                                StartupHelpers.StartupTasks.RunStartupTask()
+                                RunPendingUpdate()
                                 Return False
                             End If
 
@@ -111,7 +111,7 @@ Partial Public Class frmEndOfDay_API
                                 End If
                             Else
                                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.No Then
-                                    StartupHelpers.StartupTasks.RunStartupTask()
+                                    RunPendingUpdate()
                                     Return False
                                 End If
                             End If
@@ -119,7 +119,7 @@ Partial Public Class frmEndOfDay_API
                         Else
 
                             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & If(_finalisingAllDays, "", "") & "", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.No Then
-                                StartupHelpers.StartupTasks.RunStartupTask()
+                                RunPendingUpdate()
                                 Return False
                             End If
 
@@ -138,7 +138,7 @@ Partial Public Class frmEndOfDay_API
             ' abandons the confirmation.
             If IsPermissionAllowed(_comodFiles.Access, enumUserPerm.DENY_REVIEW_CONFIRMED_END_OF_DAY) AndAlso Not _comodFiles.Access.IsAdmin() Then
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & If(_finalisingAllDays, "", "") & "", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then
-                    StartupHelpers.StartupTasks.RunStartupTask()
+                    RunPendingUpdate()
                     Return False
                 End If
             End If
@@ -214,9 +214,10 @@ Partial Public Class frmEndOfDay_API
                         , True _
                     )
 
-                    ' This failure path runs the startup task as the other failure paths do.
+                    ' This failure path runs RunPendingUpdate, where the initialised branch runs
+                    ' the startup task instead.
                     If Not ValidateAccruals(tmpTimesheet) Then
-                        StartupHelpers.StartupTasks.RunStartupTask()
+                        RunPendingUpdate()
                         Return False
                     End If
 

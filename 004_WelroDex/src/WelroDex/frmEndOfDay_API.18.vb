@@ -66,7 +66,7 @@ Partial Public Class frmEndOfDay_API
                     ' DefaultButton2 makes Cancel the default choice. Cancel runs the pending
                     ' update and closes the form, skipping the rest of the refresh.
                     If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(624676)), MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then
-                        StartupHelpers.StartupTasks.RunStartupTask()
+                        RunPendingUpdate()
                         Me.Close()
                         Exit Sub
                     End If

@@ -305,7 +305,7 @@ Partial Public Class frmEndOfDay_API
     StaffNameFilter = CStr(GetTextBoxText(GetSearchTextBox(Me)))
     ResetScroll()
     RefreshMe(Not RosterSerialisation.RosterBridge.IsSupported(Cloud.Session.modSession.Username))
-    StartupHelpers.StartupTasks.RunStartupTask()
+    LoadEndOfDay()
   End Sub
 
 

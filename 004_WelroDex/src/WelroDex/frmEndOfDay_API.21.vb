@@ -103,8 +103,8 @@ Partial Public Class frmEndOfDay_API
             End If
         End If
 
-        App.RosterHelpers.CheckUserSiteAccess(Me, CStr(CmbSender.SelectedItem), _access)
-        StartupHelpers.StartupTasks.RunStartupTask()
+        CanAccessForm(Me, CStr(CmbSender.SelectedItem), _access)
+        RunPendingUpdate()
 
         If IsDateBeforeLimit(mtTimesheetStartDate.AddDays(miDayIndexBase14)) Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(625618), MsgBoxStyle.OkOnly, Nothing)
@@ -121,7 +121,7 @@ Partial Public Class frmEndOfDay_API
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(625816)), MsgBoxStyle.OkOnly, Nothing)
             RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
             SetSelectedComboItem(ComboBox1, sSite)
-            App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
+            CanAccessForm(Me, sSite, _access)
             AddHandler ComboBox1.SelectedIndexChanged, AddressOf OnComboSelectionChanged
             Exit Sub
         End If
@@ -130,7 +130,7 @@ Partial Public Class frmEndOfDay_API
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(626018)), MsgBoxStyle.OkOnly, Nothing)
             RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
             ComboBox1.SelectedItem = sSite
-            App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
+            CanAccessForm(Me, sSite, _access)
             AddHandler ComboBox1.SelectedIndexChanged, New EventHandler(AddressOf OnComboSelectionChanged)
             Exit Sub
         End If
@@ -139,7 +139,7 @@ Partial Public Class frmEndOfDay_API
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(626178)), MsgBoxStyle.OkOnly, Nothing)
             RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))
             SetSelectedComboItem(ComboBox1, sSite)
-            App.RosterHelpers.CheckUserSiteAccess(Me, sSite, _access)
+            CanAccessForm(Me, sSite, _access)
             AddHandler ComboBox1.SelectedIndexChanged, AddressOf OnComboSelectionChanged
             Exit Sub
         End If
@@ -152,7 +152,7 @@ Partial Public Class frmEndOfDay_API
             retReloadStartDate = _selectedDate
             Cancelled = False
             CloseForm(Me)
-            StartupHelpers.StartupTasks.RunStartupTask()
+            RefreshRosterView()
         Else
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(626324), MsgBoxStyle.OkOnly, Nothing)
             RemoveSelectedIndexChangedHandler(ComboBox1, New EventHandler(AddressOf OnComboSelectionChanged))

@@ -309,7 +309,7 @@ Partial Public Class frmEndOfDay_API
                     Else
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(621472), MsgBoxStyle.OkOnly, Nothing)
                     End If
-                    StartupHelpers.StartupTasks.RunStartupTask()
+                    RunPendingUpdate()
                     UnblockCallsToRefreshMe(False, False)
                     CloseForm(Me)
                     Exit Sub

@@ -28,7 +28,7 @@ Inherits System.Windows.Forms.Form
         If Not SaveAsIncomplete Then
 
             If Not RunEndOfDayCheck(False) Then
-                StartupHelpers.StartupTasks.RunStartupTask()
+                RunStaticAction()
                 Return False
             End If
 
@@ -75,14 +75,14 @@ Inherits System.Windows.Forms.Form
 
                         If _comodFiles.GarviDex.UseCostCentres AndAlso _comodFiles.GarviDex.ForceSalesByCostCentre Then
                             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(LookupById(622650)), MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.No Then
-                                StartupHelpers.StartupTasks.RunStartupTask()
+                                RunStaticAction()
                                 Return False
                             End If
 
                         ElseIf _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
                             If Not _comodFiles.GarviDex.EndOfDayByDepartment Then
                                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(622994), MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.No Then
-                                    StartupHelpers.StartupTasks.RunStartupTask()
+                                    RunStaticAction()
                                     Return False
                                 End If
                             Else
@@ -149,7 +149,7 @@ Inherits System.Windows.Forms.Form
                     amtt.AllocateAllPaidShiftsToPayMinutes(Me, wl.Cloud.Session.modSession.Username, _comodFiles.StaffAPI, BaseDate.AddDays(-7), True, Nothing, Nothing, Nothing, False, Not _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), lCustomisedAward, False, False, True)
 
                     If Not ConfirmAccrualUpdate(tsToUse) Then
-                        StartupHelpers.StartupTasks.RunStartupTask()
+                        RunStaticAction()
                         Return False
                     End If
                 End If

@@ -145,7 +145,7 @@ Partial Public Class frmEndOfDay_API_Faster
                                 If TimesheetUtilsv2_0._Split.modAPISplit.OverlapMinutes(DayShift.Splits.Item(ii), DayShift.Splits.Item(k)) <> 0 Then
                                     liStaffIndex = FindStaffIndex(App.RosterHelpers.CurrentStaff, DayShift.StaffCode, False)
                                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, App.RosterHelpers.CurrentStaff(liStaffIndex).FullName(False, True, False, False) & " on " & DayShift.Splits.Item(k).Department & " from " & _comodMain.ShortTime(DayShift.Splits.Item(ii).StartTime, False) & " to " & _comodMain.ShortTime(DayShift.Splits.Item(ii).EndTime, False) & ".", MsgBoxStyle.OkOnly, Nothing)
-                                    StartupHelpers.StartupTasks.RunStartupTask()
+                                    RunStaticAction()
                                     lbReturn = False
                                     Return lbReturn
                                 End If

@@ -105,7 +105,7 @@ Partial Public Class frmEndOfDay_API_Faster
                                     ' are loaded; OK stops the loop, so the warning appears at
                                     ' most once.
                                     If MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(624676), MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then
-                                        StartupHelpers.StartupTasks.RunStartupTask()
+                                        RunStaticAction()
                                         Me.Close()
                                         Return
                                     End If

@@ -149,7 +149,7 @@ Partial Public Class frmEndOfDay_API_Faster
         End If
 
         App.RosterHelpers.CheckUserSiteAccess(Me, CStr(cob.SelectedItem), _access)
-        StartupHelpers.StartupTasks.RunStartupTask()
+        RunStaticAction()
 
         If IsBeforeUnsubmittedPeriod(mtTimesheetStartDate.AddDays(miDayIndexBase14)) = True Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(625618), MsgBoxStyle.OkOnly, Nothing)
@@ -213,7 +213,7 @@ Partial Public Class frmEndOfDay_API_Faster
         Me.Close()
 
         ' This runs after Close has been requested, because Close does not end this method.
-        StartupHelpers.StartupTasks.RunStartupTask()
+        CompleteDayChange()
 
     End Sub
 

@@ -218,5 +218,18 @@ Partial Public Class frmEndOfDay_API_Faster
     Friend Shared Function IsRebrandDarkMode() As Boolean
         Return Global.WelroDex._comodMain.UseRebrandDarkMode()
     End Function
+
+    ' RunStaticAction and CompleteDayChange stand, like StartupHelpers.StartupTasks.RunStartupTask,
+    ' for a statement the first commit left out, and do nothing. In the same slots (a failed
+    ' ConfirmDay check, the clocked-in check, after the site switch) this form and
+    ' frmEndOfDay_API call RunStartupTask, RunStaticAction or RunPendingUpdate, one form the one
+    ' where the other has the other; this form's own second copy of the clocked-in check
+    ' (frmEndOfDay_API_Faster.4.vb) calls RunStartupTask where frmEndOfDay_API_Faster.20.vb calls
+    ' RunStaticAction. CompleteDayChange follows Close where frmEndOfDay_API has RefreshRosterView.
+    Private Sub RunStaticAction()
+    End Sub
+
+    Private Sub CompleteDayChange()
+    End Sub
 End Class
 End Namespace

@@ -166,7 +166,7 @@ Partial Public Class frmEndOfDay_API
                                             & _comodMain.ShortTime(oActiveShift.Splits(lDateSplit).StartTime, False) & " - " _
                                             & _comodMain.ShortTime(oActiveShift.Splits(lDateSplit).EndTime, False) & " under ", MsgBoxStyle.OkOnly, Nothing)
 
-                                    StartupHelpers.StartupTasks.RunStartupTask()
+                                    RunPendingUpdate()
 
                                     Return False
 

@@ -170,7 +170,7 @@ Partial Public Class frmImportAccruals
         ' need both.
         ShowNextStep = ShowNextStep Or mDataFormat < 1000
         btnNextStep.Enabled = ShowNextStep
-        RunStartupTask()
+        RefreshImportState()
     End Sub
 
     Private Sub HandleStepChange(ByVal accrualNameCol As Integer, ByVal accrualNameRow As Integer, ByVal msg As String, ByVal accrualValue As String, ByRef uncheckAll As Boolean)

@@ -565,5 +565,12 @@ Partial Class frmImportAccruals
     Friend Shared Function ConcatenateThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
         Return Global.WelroDex.clsSiteFiles.ConcatThreeStrings(first, second, third)
     End Function
+
+    ''' <summary>
+    ''' Stands, like RunStartupTask, for a statement the first commit left out, and does nothing:
+    ''' the form's other routines end in RunStartupTask in the same place, after their last step.
+    ''' </summary>
+    Private Sub RefreshImportState()
+    End Sub
 End Class
 End Namespace

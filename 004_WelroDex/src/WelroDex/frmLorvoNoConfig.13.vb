@@ -535,5 +535,14 @@ Partial Public Class frmLorvoNoConfig
     Friend Shared Function GetHideMatchedCheckBox(ByVal target As Object) As Object
         Return DirectCast(target, frmLorvoNoConfig).chkHideMatched
     End Function
+
+    ''' <summary>
+    ''' An obfuscated name the first commit kept, called with the staff grid's data source and its
+    ''' result unused: which method it stands for only the obfuscator's token layer could tell,
+    ''' which is not rebuilt. The filtering after the call works on the grid rows alone, so it does
+    ''' nothing here.
+    ''' </summary>
+    Friend Shared Sub DmnRea1rlHEFyseW2k6v(ByVal dataSource As Object)
+    End Sub
 End Class
 End Namespace

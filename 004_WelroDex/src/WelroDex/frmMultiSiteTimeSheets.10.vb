@@ -543,5 +543,13 @@ Partial Class frmMultiSiteTimeSheets
     Friend Shared Function GetCurrentTimestamp() As Date
         Return Global.App.RosterHelpers.GetCurrentTime()
     End Function
+
+    ''' <summary>
+    ''' Stands, like StartupHelpers.StartupTasks.RunStartupTask, for a statement the first commit
+    ''' left out, and does nothing: GetRosterDatesrange, the twin of GetTimeSheets with the same
+    ''' parameters, ends in RunStartupTask where GetTimeSheets ends in this call.
+    ''' </summary>
+    Private Sub ExecuteDeferredAction()
+    End Sub
 End Class
 End Namespace

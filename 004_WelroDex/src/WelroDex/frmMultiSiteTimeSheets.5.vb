@@ -141,7 +141,7 @@ Partial Public Class frmMultiSiteTimeSheets
             End If
         Next
 
-        StartupHelpers.StartupTasks.RunStartupTask()
+        ExecuteDeferredAction()
     End Sub
 
 End Class

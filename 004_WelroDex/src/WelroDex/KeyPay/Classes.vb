@@ -158,6 +158,19 @@ Public Class clsLeaveRequest
     Public Notes As String
     Public AutomaticallyApprove As String
 
+    Public Sub New()
+
+    End Sub
+
+    Public Sub New(EmployeeID As String, Notes As String, FromDate As String, Hours As Single, LeaveCategoryID As String, ToDate As String, AutomaticallyApprove As String)
+        Me.EmployeeID = EmployeeID
+        Me.Notes = Notes
+        Me.FromDate = FromDate
+        Me.Hours = Hours
+        Me.LeaveCategoryID = LeaveCategoryID
+        Me.ToDate = ToDate
+        Me.AutomaticallyApprove = AutomaticallyApprove
+    End Sub
 End Class
 
 Public Class clsKeyPayResponse

@@ -471,6 +471,14 @@ Namespace WelroDex.PayrollUtilsv2_0
             ''' these column objects in place.
             ''' </summary>
             Public TSColumns As Dictionary(Of Integer, Core.Timesheet.Column)
+            ''' <summary>
+            ''' An empty row for one employee; the collation adds the columns.
+            ''' </summary>
+            Public Sub New(ByVal StaffListItem As Core.StaffListItem, ByVal StaffDetailListItem As Core.StaffDetailListItem)
+                Me.StaffListItem = StaffListItem
+                Me.StaffDetailListItem = StaffDetailListItem
+                TSColumns = New Dictionary(Of Integer, Core.Timesheet.Column)
+            End Sub
             Public ReadOnly Property StaffId As Long
                 Get
                     ' CLng throws InvalidCastException when Code is not numeric. Every staff match

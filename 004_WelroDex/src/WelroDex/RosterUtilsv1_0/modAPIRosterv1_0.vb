@@ -193,7 +193,7 @@ Public Module modAPIRosterv1_0
         ' statement followed it.
         SQLt.Messages = New List(Of String)
 
-        If modDramerex.ManageBridaToInUse Then
+        If modSportal.ManageBridaToInUse Then
 
             SQLt.Messages.Add(StringTable.StringTable.GetMessageText(242248) & modSession.Host &
                               StringTable.StringTable.GetMessageText(242296) & modSession.Username &
@@ -231,7 +231,7 @@ Public Module modAPIRosterv1_0
 
                 If ActualSales > 0 Then
 
-                    If modDramerex.ManageBridaToInUse Then
+                    If modSportal.ManageBridaToInUse Then
 
                         SQLt.Messages.Add(StringTable.StringTable.GetMessageText(242314) & modSession.Host &
                                           StringTable.StringTable.GetMessageText(242648) & modSession.Username &
@@ -282,7 +282,7 @@ Public Module modAPIRosterv1_0
 
         If SalesToSend.Count > 0 Then
 
-            modDramerex.Send_SalesAndBudgetsToDramerex(modSession.Username, SalesToSend, modSession.DisableChangesToDataOnServer)
+            modSportal.Send_SalesAndBudgetsToSportal(modSession.Username, SalesToSend, modSession.DisableChangesToDataOnServer)
 
         End If
 
@@ -295,7 +295,7 @@ Public Module modAPIRosterv1_0
 
         ' The API receives Nothing rather than an empty or header-only list whenever there are no
         ' statements to run.
-        If Not modDramerex.ManageBridaToInUse Then
+        If Not modSportal.ManageBridaToInUse Then
 
             SQLt.Messages = Nothing
 

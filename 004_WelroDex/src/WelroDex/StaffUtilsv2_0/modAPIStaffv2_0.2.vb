@@ -105,8 +105,8 @@ Namespace WelroDex.StaffUtilsv2_0
                         ' code, in the order of Keys.
                         Dim strQualCode As String = stfMember.SiteInfo(strSiteCode).Qualifications.Keys(intQualCount)
                         .QualificationCode = strQualCode
-                        .QualificationAttained = stfMember.SiteInfo(strSiteCode).Qualifications(strQualCode).Attained
-                        .QualificationExpire = stfMember.SiteInfo(strSiteCode).Qualifications(strQualCode).Expiry
+                        .QualificationAttained = If(stfMember.SiteInfo(strSiteCode).Qualifications(strQualCode).Attained.Set, stfMember.SiteInfo(strSiteCode).Qualifications(strQualCode).Attained.Value, Nothing)
+                        .QualificationExpire = If(stfMember.SiteInfo(strSiteCode).Qualifications(strQualCode).Expiry.Set, stfMember.SiteInfo(strSiteCode).Qualifications(strQualCode).Expiry.Value, Nothing)
 
                     End With
 

@@ -249,7 +249,7 @@ Namespace WelroDex.StaffUtilsv2_0
             For ii As Integer = 0 To stfUse.Items.Count - 1
                 ' The first item with a matching code decides the result.
                 If stfUse.Items(ii).Code = StaffCode Then
-                    Return IsInDepartment(stfUse.Items(ii), SiteCode, Department, SiteGarviDex)
+                    Return _StaffListItem.modAPIStaffListItem.IsInDepartment(stfUse.Items(ii), SiteCode, Department, SiteGarviDex)
                 End If
             Next
             ' An unknown staff code counts as being in the site's first department only. The

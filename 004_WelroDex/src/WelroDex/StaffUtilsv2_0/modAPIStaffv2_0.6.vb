@@ -241,11 +241,11 @@ Namespace WelroDex.StaffUtilsv2_0
                     End If
                 End If
 
-                ' This runs after the refresh or retry, so WriteStaffList receives ChangedStaff as
+                ' This runs after the refresh or retry, so the local copy receives ChangedStaff as
                 ' it stands after those steps. It only runs when SiteName matches the stored
                 ' credentials' username.
                 If SiteName = _comodFiles.AppCredentials.Username Then
-                    WriteStaffList(Form, ChangedStaff)
+                    StaffListStorage.StaffListFile.Write(Form, ChangedStaff)
                 End If
 
                 oWriteResult.Succeeded = True

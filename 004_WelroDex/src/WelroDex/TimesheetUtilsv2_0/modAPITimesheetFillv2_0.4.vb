@@ -382,7 +382,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                     ' These objects come from InsertTimes and InsertTimesWeek2, so
                                     ' the caller's clock data is changed.
                                     For z As Integer = staffUse.ClockTimes.Count - 1 To 0 Step -1
-                                        Dim clockstate As clClockTimes.clClockTime = staffUse.ClockTimes(z)
+                                        Dim clockstate As clClockTimes.clClock = staffUse.ClockTimes(z)
                                         If Not clockstate.IsClockIn Then
                                             If clockstate.ClockedIntoRole <> "" Then
                                                 role = clockstate.ClockedIntoRole
@@ -406,8 +406,8 @@ Namespace WelroDex.TimesheetUtilsv2_0
                 End If
                 If useOptAllow OrElse
                 ((sSiteSettings.PromptForDeptAtClockon OrElse sSiteSettings.PromptForRoleAtClockon) AndAlso
-                sSiteSettings.EndOfDayActions <> EndOfDayActions.UseSetFinishTime) Then
-                    FillDayWithEndOfDayPaidTimes(DayIndex, InsertSchedUse, InsertTimes, InsertTimesWeek2, SiteGarviDex, sSiteSettings, payUse, SiteCode, stfUse)
+                sSiteSettings.EndOfDayActions <> clSiteSettings.enUMEndofDayActionsFromClockon.NO_ACTION) Then
+                    ConvertClocksToRoster(DayIndex, InsertSchedUse, InsertTimes, InsertTimesWeek2, SiteGarviDex, sSiteSettings, payUse, SiteCode, stfUse)
                 End If
             End If
             If InitialisePaidTimes AndAlso Not SiteGarviDex.Custom.DisableAutoPays Then

@@ -91,7 +91,7 @@ Partial Public Module modAPITimesheetFillv2_0
             ' prompt is on and RoleDeptAction is not NoChange. They run before the per-employee
             ' fill, which reads the same iRoster.
             If SiteGarviDex.Custom.UseOptAllows OrElse ((UserSettings.PromptDeptAtClockon OrElse UserSettings.PromptRoleAtClockon) AndAlso UserSettings.Time.DefaultPays.RoleDeptAction <> RoleDeptClockOnAction.NONE) Then
-                AddPayOptIns(ForDate, iRoster, InsertTimes, InsertTimesWeek2, SiteGarviDex, SiteDepts, UserSettings, payUse, SiteCode, stfUse)
+                SplitsFromClocktimes(ForDate, iRoster, InsertTimes, InsertTimesWeek2, SiteGarviDex, SiteDepts, UserSettings, payUse, SiteCode, stfUse)
             End If
         End If
 
@@ -185,7 +185,7 @@ Partial Public Module modAPITimesheetFillv2_0
             End If
 
             If SiteGarviDex.Custom.UseOptAllows OrElse ((UserSettings.PromptDeptAtClockon OrElse UserSettings.PromptRoleAtClockon) AndAlso UserSettings.Time.DefaultPays.RoleDeptAction <> RoleDeptClockOnAction.NONE) Then
-                ' FillShiftSplits takes the place of AddPayOptIns from UpdateDay.
+                ' FillShiftSplits takes the place of SplitsFromClocktimes from UpdateDay.
                 FillShiftSplits(ForDate, iRoster, InsertTimes, SiteGarviDex, SiteDepts, UserSettings, payUse, SiteCode, stfUse)
             End If
         End If
@@ -328,7 +328,7 @@ Partial Public Module modAPITimesheetFillv2_0
                 Call FillShiftFromLegacyRoster(Shift, payUse, stfUse, StartDate, DayIndex, RosterShift, Departments, False, SiteGarviDex, sSiteSettings, Nothing, Nothing)
             End If
         ElseIf sSiteSettings.TCP.DefaultPays.DefaultMethod = enmDefaultMethod.PAY_BY_CLOCK_TIMES Then
-            Call InitialisePay_ClockTimes(Shift, SiteCode, payUse, stfUse, StartDate, DayIndex, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, sSiteSettings)
+            Call PrepareTimesheetDay(Shift, SiteCode, payUse, stfUse, StartDate, DayIndex, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, sSiteSettings)
         ElseIf sSiteSettings.TCP.DefaultPays.DefaultMethod = enmDefaultMethod.PAY_BY_ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES Then
             ' The True argument is the only difference from the roster fill above, and clock times
             ' are always passed.
@@ -345,7 +345,7 @@ Partial Public Module modAPITimesheetFillv2_0
                     Call FillShiftFromLegacyRoster(Shift, payUse, stfUse, StartDate, DayIndex, RosterShift, Departments, False, SiteGarviDex, sSiteSettings, Nothing, Nothing)
                 End If
             Else
-                Call InitialisePay_ClockTimes(Shift, SiteCode, payUse, stfUse, StartDate, DayIndex, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, sSiteSettings)
+                Call PrepareTimesheetDay(Shift, SiteCode, payUse, stfUse, StartDate, DayIndex, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, sSiteSettings)
             End If
         End If
 
@@ -393,7 +393,7 @@ Partial Public Module modAPITimesheetFillv2_0
                 Call FillShiftFromRoster(ForDate, Shift, payUse, stfUse, StartDate, RosterShift, Departments, False, SiteGarviDex, UserSettings, Nothing, Nothing)
             End If
         ElseIf UserSettings.Time.DefaultPays.Method = DefaultPayByMethod.CLOCK_TIMES Then
-            Call InitialisePay_ClockTimes(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, SiteDepts, UserSettings)
+            Call PrepareTimesheetDayV2(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, SiteDepts, UserSettings)
         ElseIf UserSettings.Time.DefaultPays.Method = DefaultPayByMethod.ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES Then
             Call FillShiftFromRoster(ForDate, Shift, payUse, stfUse, StartDate, RosterShift, Departments, True, SiteGarviDex, UserSettings, InsertTimes, InsertTimesWeek2)
         ElseIf UserSettings.Time.DefaultPays.Method = DefaultPayByMethod.ROSTER_INCLUDING_EMPLOYEES_WITH_CLOCK_TIMES Then
@@ -406,7 +406,7 @@ Partial Public Module modAPITimesheetFillv2_0
                     Call FillShiftFromRoster(ForDate, Shift, payUse, stfUse, StartDate, RosterShift, Departments, False, SiteGarviDex, UserSettings, Nothing, Nothing)
                 End If
             Else
-                Call InitialisePay_ClockTimes(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, SiteDepts, UserSettings)
+                Call PrepareTimesheetDayV2(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, InsertTimesWeek2, SiteGarviDex, SiteDepts, UserSettings)
             End If
         End If
 

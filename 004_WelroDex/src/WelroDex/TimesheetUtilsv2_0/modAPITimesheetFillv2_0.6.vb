@@ -35,7 +35,7 @@ Partial Public Module modAPITimesheetFillv2_0
             End If
 
         ElseIf UserSettings.Time.DefaultPays.Method = ObsaTo.Core.DefaultPayByMethod.CLOCK_TIMES Then
-            InitialisePaidShiftTimesByClockTimes_V2(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, SiteGarviDex, SiteDepts, UserSettings)
+            PrepareShiftSplits(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, SiteGarviDex, SiteDepts, UserSettings)
 
         ElseIf UserSettings.Time.DefaultPays.Method = ObsaTo.Core.DefaultPayByMethod.ROSTER_EXCLUDING_EMPLOYEES_WITHOUT_CLOCK_TIMES Then
             ' True makes the fill drop rostered splits with no clock entry for the day unless
@@ -55,7 +55,7 @@ Partial Public Module modAPITimesheetFillv2_0
                     Call FillShiftFromRoster(ForDate, Shift, payUse, stfUse, StartDate, RosterShift, Departments, False, SiteGarviDex, UserSettings, Nothing, Nothing)
                 End If
             Else
-                InitialisePaidShiftTimesByClockTimes_V2(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, SiteGarviDex, SiteDepts, UserSettings)
+                PrepareShiftSplits(ForDate, Shift, SiteCode, payUse, stfUse, StartDate, RosterShift, FirstDayOfNextClockFile, Departments, InsertTimes, SiteGarviDex, SiteDepts, UserSettings)
             End If
         End If
 
@@ -456,7 +456,7 @@ Partial Public Module modAPITimesheetFillv2_0
         Dim PreviousDept As String = ""
         PreviousDept = RosterShift.Splits(0).Department
 
-        Dim iDayPay As ObsaTo.Core.Group = GetPayGroup(stfUse, PayGroup)
+        Dim iDayPay As ObsaTo.Core.Group = _StaffListItem.modAPIStaffListItem.GetPayGroup(stfUse, PayGroup)
 
         If iDayPay IsNot Nothing Then
             For LX As Integer = 0 To RosterShift.Splits.Count - 1
@@ -587,7 +587,7 @@ Partial Public Module modAPITimesheetFillv2_0
         Dim PreviousDept As String = ""
         PreviousDept = RosterShift.Splits(0).Department
 
-        Dim iDayPay As ObsaTo.Core.Group = GetPayGroup(stfUse, PayGroup)
+        Dim iDayPay As ObsaTo.Core.Group = _StaffListItem.modAPIStaffListItem.GetPayGroup(stfUse, PayGroup)
 
         If iDayPay IsNot Nothing Then
             For LX As Integer = 0 To RosterShift.Splits.Count - 1

@@ -33,7 +33,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                         ' Splits with no role are skipped and not counted in outNumRemoved.
                         If shiftUse.Splits(numSplits).Role = "" Then GoTo cont
 
-                        Dim stfGrp As ObsaTo.Core.Group = stfUse.GetCurrentGroupForStaffCode(shiftUse.StaffCode, payUse)
+                        Dim stfGrp As ObsaTo.Core.Group = StaffUtilsv2_0.modAPIStaffv2_0.GetPayGroup(stfUse, shiftUse.StaffCode, payUse)
                         ' A staff member with no current group in this pay group loses the role on
                         ' every split that has one.
                         If stfGrp Is Nothing Then

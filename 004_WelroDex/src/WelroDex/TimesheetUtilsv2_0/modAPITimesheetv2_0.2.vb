@@ -12,8 +12,8 @@ Partial Public Module modAPITimesheetv2_0
 
         Dim OneTimesheet As New clSubmitted
         OneTimesheet.Staff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(Timesheet.Staff)
-        OneTimesheet.PayGroups = Timesheet.PayGroups
-        OneTimesheet.Columns = CType(Timesheet.PayGroups, clSubmitted.clColumns)
+        OneTimesheet.PayGroups = ToOldPayGroupFormat(Timesheet.PayGroups)
+        OneTimesheet.Columns = PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertToOldColumnFormat(Timesheet.PayGroups)
         OneTimesheet.AccrualsProcessed = Timesheet.AccrualsProcessed
         OneTimesheet.CustomisedAward = Timesheet.CustomisedAward
         OneTimesheet.TimeSheetStartDate = StartDate
@@ -57,7 +57,7 @@ Partial Public Module modAPITimesheetv2_0
                         Exit For
                     End If
                 Next
-                Dim AddRow As clSubmitted.clRow = CType(OneTimesheet.Rows(Day.Shifts(ShiftCount).StaffCode, IsNonPayroll), clSubmitted.clRow)
+                Dim AddRow As clSubmitted.clRow = OneTimesheet.Rows.AddIfNew(Day.Shifts(ShiftCount).StaffCode, IsNonPayroll)
                 AddRow.PayGroup = StaffPayGroup
 
                 For SplitCount = 0 To Day.Shifts(ShiftCount).Splits.Count - 1
@@ -118,10 +118,10 @@ Partial Public Module modAPITimesheetv2_0
                 End If
             Else
                 'Do the award rates now
-                Dim listAltRate As New List(Of StaffUtilsv1_0.clStaff.clAltRate)()
+                Dim listAltRate As New List(Of clStaff.clAltRate)()
                 For i = 0 To Timesheet.Staff.Item(StaffNum).AltRates.Count - 1
                     Dim RateKey As String = Timesheet.Staff.Item(StaffNum).AltRates.Keys(i)
-                    Dim Altrate As New StaffUtilsv1_0.clStaff.clAltRate
+                    Dim Altrate As New clStaff.clAltRate
                     Altrate.Column = RateKey
                     Altrate.PayrollCode = Timesheet.Staff.Item(StaffNum).AltRates.Item(RateKey).PayrollCode
                     Altrate.ParallelPayrollCode = Timesheet.Staff.Item(StaffNum).AltRates.Item(RateKey).ParallelPayrollCode
@@ -150,10 +150,10 @@ Partial Public Module modAPITimesheetv2_0
             Next
             ' Uses the same code and non-payroll flag as the shift lookup, so a staff member's
             ' adjustments land on the same row as their splits.
-            Dim AddRow As clSubmitted.clRow = CType(OneTimesheet.Rows(AdjustKey, StaffNonPayroll), clSubmitted.clRow)
+            Dim AddRow As clSubmitted.clRow = OneTimesheet.Rows.AddIfNew(AdjustKey, StaffNonPayroll)
             AddRow.PayGroup = StaffPayGroup
             For i = 0 To MatchingAdjustments.Count - 1
-                AddRow.SetAdjust(MatchingAdjustments(i).Index, MatchingAdjustments(i).Adjust)
+                AddRow.Adjustments(MatchingAdjustments(i).Index) = MatchingAdjustments(i).Adjust
             Next
         Next
 

@@ -26,7 +26,7 @@ Partial Public Module modAPITimesheetv2_0
                 For k As Integer = ThisShift.Splits.Count - 1 To 0 Step -1
                     ' Blank roles are skipped and are not counted as removed.
                     If ThisShift.Splits(k).Role = "" Then Continue For
-                    Dim stfToUse As clGroups.clGroup = stfUse.FindStaff(ThisShift.StaffCode, GroupToUse)
+                    Dim stfToUse As clGroups.clGroup = _comodMain.GetPayGroup(stfUse, ThisShift.StaffCode, GroupToUse)
                     ' A staff member not found in the pay group loses every role on the shift, and
                     ' each one is counted.
                     If stfToUse Is Nothing Then ThisShift.Splits(k).Role = "" : outNumRemoved += 1 : Continue For
@@ -38,7 +38,7 @@ Partial Public Module modAPITimesheetv2_0
                         ThisShift.Splits(k).Role = ""
                     Else
                         'Check Allowance - just to be safe!
-                        If DirectCast(_comodFiles.SiteSettings.Allowances, List(Of String)).IndexOf(ThisShift.Splits(k).Role) <> -1 Then Continue For
+                        If _comodFiles.SiteSettings.Allowances.IndexOf(ThisShift.Splits(k).Role) <> -1 Then Continue For
                         ThisShift.Splits(k).Role = ""
                     End If
                     ' Reached only after a role has been cleared, so the count matches the blanked
@@ -62,7 +62,7 @@ Partial Public Module modAPITimesheetv2_0
                 Dim ThisShift As ObsaTo.Core.Timesheet.Shift = Timesheet.Days(ThisDate).Shifts(j)
                 For k As Integer = ThisShift.Splits.Count - 1 To 0 Step -1
                     If ThisShift.Splits(k).Role = "" Then Continue For
-                    Dim stfToUse As clGroups.clGroup = stfUse.FindStaff(ThisShift.StaffCode, GroupToUse)
+                    Dim stfToUse As clGroups.clGroup = StaffUtilsv2_0.modAPIStaffv2_0.GetPayGroup(stfUse, ThisShift.StaffCode, GroupToUse)
                     If stfToUse Is Nothing Then ThisShift.Splits(k).Role = "" : outNumRemoved += 1 : Continue For
                     'Check Valid Role
                     Dim RoleIndex As Integer = GroupToUse.IndexOfRole(ThisShift.Splits(k).Role, stfToUse.Name)
@@ -72,7 +72,7 @@ Partial Public Module modAPITimesheetv2_0
                         ThisShift.Splits(k).Role = ""
                     Else
                         'Check Allowance - just to be safe!
-                        If DirectCast(_comodFiles.SiteSettings.Allowances, List(Of String)).IndexOf(ThisShift.Splits(k).Role) <> -1 Then Continue For
+                        If _comodFiles.SiteSettings.Allowances.IndexOf(ThisShift.Splits(k).Role) <> -1 Then Continue For
                         ThisShift.Splits(k).Role = ""
                     End If
                     outNumRemoved += 1
@@ -107,7 +107,7 @@ Partial Public Module modAPITimesheetv2_0
             'Not Applicable on Public Holidays
             For i As Integer = 0 To ThisDayParts.Count - 1
                 'Check daypart
-                If ThisDayParts(i).Intersects(ThisSplitPeriod) > 0 Then Return False
+                If ThisDayParts(i).OverlapMinutes(ThisSplitPeriod) > 0 Then Return False
             Next
         End If
 

@@ -121,7 +121,7 @@ Public Module modAPIUpgradev2_0
                     lDownloadedBytes = 0
 
                     Dim oFileLengths As New List(Of Long)
-                    If Not CloudStorage.StorageClient.GetFileDetailsForMultipleFiles(GetMessageText(17212), New List(Of String), oData.ErrorMessage, oFileLengths) Then
+                    If Not CloudStorage.StorageClient.TryListKeys(GetMessageText(17212), New List(Of String), oData.ErrorMessage, oFileLengths) Then
                         oData.Success = False
                         Return oData
                     End If
@@ -136,7 +136,7 @@ Public Module modAPIUpgradev2_0
 
                     oFileLengths = New List(Of Long)
                     Dim oDLLNames As List(Of String) = Nothing
-                    If Not CloudStorage.StorageClient.GetFileDetailsForMultipleFiles(GetMessageText(17356), oDLLNames, oData.ErrorMessage, oFileLengths) Then
+                    If Not CloudStorage.StorageClient.TryListKeys(GetMessageText(17356), oDLLNames, oData.ErrorMessage, oFileLengths) Then
                         oData.Success = False
                         Return oData
                     End If
@@ -151,7 +151,7 @@ Public Module modAPIUpgradev2_0
                     If bNewVersionAvailable Then
                         Dim oUpgradeFiles As New List(Of String)
                         Dim sUpgradeFolder As String = String.Concat(My.Application.Info.AssemblyName, GetMessageText(17368), oVersionDetails.Version.Major.ToString, GetMessageText(17374), oVersionDetails.Version.Minor.ToString, GetMessageText(17374), oVersionDetails.Version.Build.ToString, GetMessageText(17374), oVersionDetails.Version.Revision.ToString)
-                        If Not CloudStorage.StorageClient.GetFileDetailsForMultipleFiles(sUpgradeFolder, oUpgradeFiles, oData.ErrorMessage, oFileLengths) Then
+                        If Not CloudStorage.StorageClient.TryListKeys(sUpgradeFolder, oUpgradeFiles, oData.ErrorMessage, oFileLengths) Then
                             oData.Success = False
                             Return oData
                         End If

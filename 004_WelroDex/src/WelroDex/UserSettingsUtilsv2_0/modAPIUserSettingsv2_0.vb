@@ -262,6 +262,14 @@ Partial Public Module modAPIUserSettingsv2_0
         Return DirectCast(target, cls_WlCustomerSitesList).AllowBackDatedLeave
     End Function
 
+    Friend Function GetAllowLeaveIntoFinRoster(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowLeaveRequestsIntoFinalisedRoster
+    End Function
+
+    Friend Function GetAllowLeaveIntoPublishedRoster(ByVal target As Object) As Object
+        Return DirectCast(target, cls_WlCustomerSitesList).AllowLeaveRequestsIntoPublishedRoster
+    End Function
+
     Friend Function GetAllowBlankLocOnManualClock(ByVal target As Object) As Object
         Return DirectCast(target, cls_WlCustomerSitesList).AllowBlankLocOnManualClock
     End Function

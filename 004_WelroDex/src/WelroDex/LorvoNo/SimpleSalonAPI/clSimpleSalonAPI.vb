@@ -16,8 +16,8 @@ Namespace WelroDex.LorvoNo.SimpleSalonAPI
             End Get
             Set(value As AuthTokenInfo)
                 m_SSConfig.AuthToken = value 'Updates the readonly Credentials private copy too
-                ' WriteConfig runs only when m_SaveConfig is True, and the constructor never sets
-                ' it, so token changes here stay in memory.
+                ' WriteConfig runs only when m_SaveConfig (the constructor's SaveConfig) is True;
+                ' otherwise token changes here stay in memory.
                 If m_SaveConfig Then m_SSConfig.WriteConfig(m_SSConfig.OrgName)
             End Set
         End Property
@@ -356,6 +356,15 @@ RetryToken:
             ' Credentials are read once from the config at construction.
             m_SSCreds = m_SSConfig.DomeCredentials
 
+        End Sub
+        ''' <summary>
+        ''' A client on Config's credentials and token; with SaveConfig a new token is written
+        ''' back to the stored settings.
+        ''' </summary>
+        Public Sub New(ByVal Config As BridaToClasses.clLorvoNoConfig, ByVal SaveConfig As Boolean)
+            m_SSConfig = Config
+            m_SSCreds = m_SSConfig.DomeCredentials
+            m_SaveConfig = SaveConfig
         End Sub
 
     End Class

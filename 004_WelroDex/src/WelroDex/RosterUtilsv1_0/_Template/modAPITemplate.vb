@@ -27,7 +27,7 @@ Namespace WelroDex.RosterUtilsv1_0._Template
 
             ' With ReEnableControlsOnSuccess False, the caller must re-enable the form after a
             ' successful load.
-            Result = _comodLockForm.DoProcess(Form, New _comodLockForm.delRoutineToCall(AddressOf LoadTemplate), Params, ReEnableControlsOnSuccess:=ReEnableControlsOnSuccess)
+            Result = _comodLockForm.DoProcess(Form, New _comodLockForm.delRoutineToCall(AddressOf LoadTemplate), Params, "", "", False, ReEnableControlsOnSuccess:=ReEnableControlsOnSuccess)
             ' A Nothing result returns False without showing any message here.
             If Result Is Nothing Then Return False
 
@@ -142,7 +142,7 @@ Namespace WelroDex.RosterUtilsv1_0._Template
             Params.OrigTemplate = OrigTemplate
             Params.ChangedTemplate = ChangedTemplate
 
-            Result = _comodLockForm.DoProcess(Form, New _comodLockForm.delRoutineToCall(AddressOf SaveTemplate), Params, ReEnableControlsOnSuccess:=ReEnableControlsOnSuccess)
+            Result = _comodLockForm.DoProcess(Form, New _comodLockForm.delRoutineToCall(AddressOf SaveTemplate), Params, "", "", False, ReEnableControlsOnSuccess:=ReEnableControlsOnSuccess)
             If Result Is Nothing Then Return False
 
             ' A save with warnings still returns True after showing them.

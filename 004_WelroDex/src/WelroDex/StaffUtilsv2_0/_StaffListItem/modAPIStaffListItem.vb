@@ -910,7 +910,7 @@ Public Module modAPIStaffListItem
         ' global settings, unless departments are centrally owned. The list can still come back
         ' empty. This overload reads _comodFiles.GarviDex, not a passed setting.
         If lstRet.Count = 0 Then
-            If _comodFiles.GarviDex.DepartmentOption <> enumDeptOwner.CENTRAL AndAlso _comodFiles.GarviDex.Departments.Count > 0 Then
+            If _comodFiles.GarviDex.DepartmentOption <> ObsaTo.Core.DeptsControlledBy.CENTRAL AndAlso _comodFiles.GarviDex.Departments.Count > 0 Then
                 lstRet.Add(_comodFiles.GarviDex.Departments(0).Name)
             End If
 
