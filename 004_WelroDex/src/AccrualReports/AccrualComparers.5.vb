@@ -69,13 +69,13 @@ Partial Module AccrualComparers
 
             Dim site As clGarviDexSettings.clSite = _comodFiles.GarviDex.Sites.Item(siteId)
 
-            ' The MYOB settings are created on first use, so GetCompanyFile below is never called
+            ' The MYOB settings are created on first use, so IndexOfCompanyFile below is never called
             ' on Nothing.
             If _comodFiles.GlobalSettings.MYOB Is Nothing Then
                 _comodFiles.GlobalSettings.MYOB = New clGlobalSettings.MyobSettings
             End If
 
-            Dim companyFileIndex As Integer = _comodFiles.GlobalSettings.MYOB.GetCompanyFile(site.SiteName)
+            Dim companyFileIndex As Integer = _comodFiles.GlobalSettings.MYOB.IndexOfCompanyFile(site.SiteName)
 
             Dim newItem As clSubmittedItem = New clSubmittedItem()
 

@@ -137,7 +137,7 @@ Partial Module RosterHelpers
     End Sub
 
     Sub NotifyRosterChanged(ByVal userName As String, ByVal staff As clStaff, ByVal updateList As Boolean, ByVal showDetail As Boolean, ByRef lvList As ListView, ByVal weekStart As Date, ByVal columns As List(Of String), ByVal includeAll As Boolean, ByVal currentRoster As clRoster, ByVal rosterType As modEnums.enumRosterType, ByRef submitted As clSubmitted, Optional ByVal index As Integer = 0)
-        If updateList Then RosterPrinting2.RosterPrintHelper.UpdateStaffListView(userName, staff, lvList, columns, weekStart, includeAll, currentRoster, submitted, showDetail)
+        If updateList Then RosterPrinting2.RosterPrintHelper.PrintRoster(userName, staff, lvList, columns, weekStart, includeAll, currentRoster, submitted, showDetail)
         Select Case rosterType
             ' The callback is copied to a local before the null test, so a concurrent reset cannot
             ' make the call hit Nothing. Normal rosters pass a second formatted date; other types

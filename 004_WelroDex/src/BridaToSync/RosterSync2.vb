@@ -136,7 +136,7 @@ Module RosterSync2
                     If str <> "" Then
                         ' A row whose JSON cannot be read is skipped and does not stop the load.
                         Try
-                            Dim SSD As SimpleSalonAPI.SimpleSalonSiteInfo = JsonHelper.FromJson(Of SimpleSalonAPI.SimpleSalonSiteInfo)(str)
+                            Dim SSD As SimpleSalonAPI.SimpleSalonSiteInfo = JsonHelper.FROMJS(Of SimpleSalonAPI.SimpleSalonSiteInfo)(str)
                             If Copy_CompaniesStrings.Contains(SSD.SiteCode) Then
                                 Copy_CompaniesStrings.Remove(SSD.SiteCode)
                             End If
@@ -211,7 +211,7 @@ Module RosterSync2
             Dim SiteInfo As SimpleSalonAPI.SimpleSalonSiteInfo = SiteInfos(i)
             SiteCodes.Add(SiteInfo.SiteCode)
             Dim MappingCount As Integer = SiteInfo.RosterTypeMappings.Count
-            Dim Json As String = JsonHelper.ToJson(SiteInfo)
+            Dim Json As String = JsonHelper.JS(SiteInfo)
             If Json <> "" Then
                 ' The JSON goes inside a quoted SQL literal, so quotes in it must be escaped.
                 Json = SqlUtils.EscapeSql(Json)

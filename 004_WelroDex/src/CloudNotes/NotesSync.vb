@@ -15,7 +15,7 @@ Module NotesSync
             outNotes = New Notes
             Return False
         End If
-        outNotes = ReadAPIObject(Of Notes)(False, Form, NotesPath, Core_Strings.Notes, New Notes, True, False, Read, True, False)
+        outNotes = ReadAPIObject(Of Notes)(False, Form, NotesPath, NOTES_FILENAME, New Notes, True, False, Read, True, False)
     End Function
     Public Function Write(Form As Form, Notes As Notes) As Boolean
         ' Reports success without writing when there are no stored credentials or the users
@@ -23,7 +23,7 @@ Module NotesSync
         If AppCredentials Is Nothing Then
             Return True
         ElseIf modSession.Username = AppCredentials.Username Then
-            Write = WriteAPIObject(False, Form, NotesPath, Core_Strings.Notes, Notes, True, False, "", False)
+            Write = WriteAPIObject(False, Form, NotesPath, NOTES_FILENAME, Notes, True, False, "", False)
         Else
             Return True
         End If

@@ -34,7 +34,7 @@ Friend Class DaySelectionForm
                 ' this is not checked
                 ' if this has confirmed value, then ask user if they want to void the signature
                 If (SubmittedSettings.DayIsConfirmed(DayIndex) = True) Then
-                    tmpDayName = GetWeekdayNameFromIndex(DayIndex, AREA_STARTING_WEEKDAY).ToString
+                    tmpDayName = GetWeekdayNameFromIndex(DayIndex, _comodFiles.GarviDex.StartingWeekDayIndex, False).ToString
                     retVal = MsgBox("WARNING!! You are about to erase the signature for " & tmpDayName & ", which was: " & SubmittedSettings.DayAuthor(DayIndex) & "." & vbCrLf & vbCrLf & "After this dialog box closes, to erase the signature, press ENTER, otherwise press SPACEBAR to cancel.", MsgBoxStyle.Question Or MsgBoxStyle.Critical Or MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2)
                     ' Cancel keeps the dialog open, but SelectedDays may already hold new values
                     ' for the earlier days.

@@ -127,8 +127,8 @@ Partial Friend Class PrintOptionsForm
         Me.Text = "Print Preview - " & _title ' set title
         ' The orientation argument is used directly as the landscape setting, so True prints
         ' landscape.
-        _printJob.DefaultPageSettings.Landscape = _allowchangeorientation ' setup page
-        _printJob.DocumentName = _title
+        GetDocument().DefaultPageSettings.Landscape = _allowchangeorientation ' setup page
+        GetDocument().DocumentName = _title
         _isLandscape = _allowchangeorientation
         _defaultLandscape = _allowchangeorientation ' allow user to change orientation
         _keepPageBreaks = _allowchangefromtime

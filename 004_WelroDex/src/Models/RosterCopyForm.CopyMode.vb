@@ -10,5 +10,8 @@ Partial Class RosterCopyForm
         CREATE_ROSTER_TEMPLATE
     End Enum
 
+    ''' <summary>The template a new template is copied from (create-template mode).</summary>
+    Public CopyFromName As String = ""
+
 End Class
 End Namespace

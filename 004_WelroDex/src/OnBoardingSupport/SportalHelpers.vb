@@ -260,14 +260,14 @@ Partial Friend Module SportalHelpers
         If st_serialise <> "" Then
             ' The record is stored scrambled, the inverse of the unscramble in LoadStaffInfo.
             Dim st_ScrambleData As String = modSportal_SharedClasses.ScrambleDataStr(st_serialise)
-            filename = filename.Replace(GetMessageText(91464), NameFormatting.NameCase.CAP56a7DkoA(staff.SiteCode))
-            filename = filename.Replace(GetMessageText(461188), NameFormatting.NameCase.CAP56a7DkoA(staff.PinCode))
-            filename = filename.Replace(GetMessageText(125316), NameFormatting.NameCase.CAP56a7DkoA(staff.FirstName))
-            filename = filename.Replace(GetMessageText(461166), NameFormatting.NameCase.CAP56a7DkoA(staff.Surname))
+            filename = filename.Replace(GetMessageText(91464), EscapeSqlValue(staff.SiteCode))
+            filename = filename.Replace(GetMessageText(461188), EscapeSqlValue(staff.PinCode))
+            filename = filename.Replace(GetMessageText(125316), EscapeSqlValue(staff.FirstName))
+            filename = filename.Replace(GetMessageText(461166), EscapeSqlValue(staff.Surname))
             ' A Date equal to Nothing is the unset 01/01/0001 value, which is stored as the
             ' placeholder instead.
             filename = filename.Replace(GetMessageText(462148), If(staff.DOB <> Nothing, staff.DOB.ToString(GetMessageText(17108)), GetMessageText(31428)))
-            filename = filename.Replace(GetMessageText(125342), NameFormatting.NameCase.CAP56a7DkoA(staff.EmployeeEmail))
+            filename = filename.Replace(GetMessageText(125342), EscapeSqlValue(staff.EmployeeEmail))
             filename = filename.Replace(GetMessageText(492510), If(staff.PayrollEmailSent, GetMessageText(12138), GetMessageText(12132)))
             ' A sent time is recorded only when its flag is set.
             filename = filename.Replace(GetMessageText(492550), If(staff.PayrollEmailSent, staff.PayrollEmailSentOn.ToString(GetMessageText(34360)), GetMessageText(31428)))
@@ -276,7 +276,7 @@ Partial Friend Module SportalHelpers
             filename = filename.Replace(GetMessageText(492678), Date.Now.ToString(GetMessageText(34360)))
             ' Both local and UTC times are recorded for the same moment.
             filename = filename.Replace(GetMessageText(492718), Date.Now.ToUniversalTime().ToString(GetMessageText(34360)))
-            filename = filename.Replace(GetMessageText(492754), NameFormatting.NameCase.CAP56a7DkoA(st_ScrambleData))
+            filename = filename.Replace(GetMessageText(492754), EscapeSqlValue(st_ScrambleData))
             ' The status is stored as its integer value, so renumbering the enum changes how
             ' stored records read back.
             filename = filename.Replace(GetMessageText(492800), CInt(staff.OnBoardingStatus).ToString())

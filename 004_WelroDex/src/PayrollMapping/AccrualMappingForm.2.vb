@@ -145,7 +145,7 @@ Partial Friend Class AccrualMappingForm
         Me.lblisnew.Text = ""
 
         ' SelectedValue must convert to an Integer for the payroll format enum.
-        MatchingImport = ImportHelpers.GetFileMapping(CType(CInt(Me.cmbPayrollFormat.SelectedValue), modEnums.enmPayrollFormat), AccrualName)
+        MatchingImport = ImportHelpers.LookupAccrualMapping(CType(CInt(Me.cmbPayrollFormat.SelectedValue), modEnums.enmPayrollFormat), AccrualName)
 
         If MatchingImport Is Nothing Then
             Me.lblisnew.Text = "No Import Mappings in System - Add New Mapping"

@@ -30,7 +30,7 @@ Partial Friend Class AccrualMappingForm
 
         If MessageDialogs.MessageBoxCompat.ShowMessage(Me, msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, StringTable.StringTable.GetMessageText(316778)) = DialogResult.Yes Then
             'first, copy the mapping
-            newbatch = _comodMain.Clone(Of clsFileMapping)(Helpers.ImportHelpers.LoadAccrualSchema(cmbPayrollFormat.SelectedValue, CopyFromBatch))
+            newbatch = _comodMain.Clone(Of clsFileMapping)(Helpers.ImportHelpers.LookupAccrualMapping(cmbPayrollFormat.SelectedValue, CopyFromBatch))
             ' Point the copy at the target batch before it is added.
             newbatch.PayGroupBatch = PayGroupBatch
             ' Walk backwards so RemoveAt does not shift entries still to be checked. Exit For

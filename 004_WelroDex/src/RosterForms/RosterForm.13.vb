@@ -200,7 +200,7 @@ Partial Friend Class RosterForm
 
         ctlSales.SetDepartmentFilter(_selectedDepartments)
         ' Any nonzero roster type counts as rotating.
-        ctlSales.Rotating = CBool(App.RosterHelpers.RosterType)
+        ctlSales.IsRotatingOrTemplate = CBool(App.RosterHelpers.RosterType)
         LoadSiteOptions()
         UpdateViewVisibility(False)
     End Sub

@@ -149,8 +149,8 @@ Namespace RosterForms
             ' get accrual employees for pop up
             _currentRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(RosterHelpers.RosterDate, _currentRoster2)
             Dim employees As New List(Of String)
-            ' Only checked employee names are passed. With none checked, the list is empty.
-            For Each employeeName As String In clbEmployees.CheckedItems
+            ' Only the checked departments are passed. With none checked, the list is empty.
+            For Each employeeName As String In UctComboboxChecklist1.CheckedItems
                 employees.Add(employeeName)
             Next
 

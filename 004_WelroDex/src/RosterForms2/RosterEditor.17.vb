@@ -120,7 +120,7 @@ Partial Friend Class RosterEditor
         If display Then
             ' Can only disable Delete, never enable it.
             If btnDelete.Enabled Then
-                btnDelete.Enabled = CanDelete(_comodFiles.Access)
+                btnDelete.Enabled = Access.DeleteRosters
             End If
 
             mbChangedForNewLook = True

@@ -230,7 +230,7 @@ Partial Friend Class RosterEditor
             ' A finalised roster locks adding, copying, undo and redo.
             If CurrentRoster.Finalised Then
                 If nlbtnFinalise.Enabled Then
-                    nlbtnFinalise.Enabled = _comodFiles.Access.IsAdmin() OrElse Not _comodFiles.Access.Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
+                    nlbtnFinalise.Enabled = _comodFiles.Access.CanUnfinalise
                 End If
                 nlbtnFinalise.Text = ""
                 nlbtnFinalise.Style = NewButton.NewButtonStyle.LOCK

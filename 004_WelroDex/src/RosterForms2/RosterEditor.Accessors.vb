@@ -247,14 +247,9 @@ Partial Friend Class RosterEditor
         Return DirectCast(access, WelroDex.clAccess).IsAdmin()
     End Function
 
-    ''' <summary>
-    ''' A finalised roster may be deleted by an administrator, or by a user who is not denied
-    ''' unfinalising rosters.
-    ''' </summary>
+    ''' <summary>Whether the user may delete a finalised roster (clAccess.DeleteRosters).</summary>
     Friend Shared Function CanDelete(ByVal access As Object) As Boolean
-        With DirectCast(access, WelroDex.clAccess)
-            Return .IsAdmin() OrElse Not .Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
-        End With
+        Return DirectCast(access, WelroDex.clAccess).DeleteRosters
     End Function
 
     Friend Shared Function CheckRemoteStatus() As Boolean

@@ -2,6 +2,8 @@ Imports Microsoft.VisualBasic
 Imports System
 
 Namespace StringHelpers
+    ' left out of the build: nothing calls it, and the site lookup table (LookupDS) of an old library stands nowhere here
+#If False Then
     Module TextUtilities
         Public Function GetMessageByFlag(ByVal booleanbit As Boolean) As String
             Select Case booleanbit
@@ -25,4 +27,5 @@ Namespace StringHelpers
             End Select
         End Function
     End Module
+#End If
 End Namespace

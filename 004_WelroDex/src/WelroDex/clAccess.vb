@@ -366,6 +366,33 @@ Public Class clAccess
         Return mbIsSystemEngineer
     End Function
 
+    ''' <summary>
+    ''' Signed in with engineer credentials, at the engineering level or at the user level the login
+    ''' offers instead (CreateAccessFromUserLogin sets PureAPIMasqueradingAs only on those paths).
+    ''' </summary>
+    Public ReadOnly Property LoggedInAsDataOperator() As Boolean
+        Get
+            Return mbIsSystemEngineer OrElse Not String.IsNullOrEmpty(PureAPIMasqueradingAs)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Deleting a finalised roster is left to a system engineer, as the roster form does for a
+    ''' finalised or confirmed roster.
+    ''' </summary>
+    Public ReadOnly Property DeleteRosters() As Boolean
+        Get
+            Return mbIsSystemEngineer
+        End Get
+    End Property
+
+    ''' <summary>Administrators, and users not denied it, may unfinalise a roster.</summary>
+    Public ReadOnly Property CanUnfinalise() As Boolean
+        Get
+            Return IsAdmin() OrElse Not Allowed(enumUserPerm.DENY_UNFINALISE_ROSTERS)
+        End Get
+    End Property
+
     Public Function IsAdmin() As Boolean
         If mbIsSystemEngineer Then
             Return True

@@ -467,7 +467,7 @@ Namespace WelroDex
   End Sub
 
   ''' <summary>An opaque colour from hue (0-360), saturation and lightness (0-1).</summary>
-  Private Shared Function ColourFromHsl(ByVal hue As Double, ByVal saturation As Double, ByVal lightness As Double) As Color
+  Friend Shared Function ColourFromHsl(ByVal hue As Double, ByVal saturation As Double, ByVal lightness As Double) As Color
     Dim chroma As Double = (1 - Math.Abs(2 * lightness - 1)) * saturation
     Dim h As Double = hue / 60.0
     Dim x As Double = chroma * (1 - Math.Abs(h Mod 2 - 1))

@@ -464,7 +464,7 @@ Namespace WelroDex
         ''' ByColumnIndex and ThenByColumnIndex are zero-based cell indexes. Pass -1 for
         ''' ThenByColumnIndex to sort on one key only.
         ''' </summary>
-        Public Sub Sort(ByVal ByColumnIndex As Integer, Optional ByVal TryConvertToInt As Boolean = False, Optional ByVal ThenByColumnIndex As Integer = -1, Optional ByVal TryConvertThenByToInt As Boolean = False)
+        Public Overloads Sub Sort(ByVal ByColumnIndex As Integer, Optional ByVal TryConvertToInt As Boolean = False, Optional ByVal ThenByColumnIndex As Integer = -1, Optional ByVal TryConvertThenByToInt As Boolean = False)
             Dim cpm As New RowComparer(ByColumnIndex, TryConvertToInt, ThenByColumnIndex, TryConvertThenByToInt)
 
             ' List.Sort is not a stable sort. Rows that the comparer treats as equal may not keep

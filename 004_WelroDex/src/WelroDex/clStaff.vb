@@ -984,6 +984,13 @@ Namespace WelroDex
             End Get
         End Property
 
+        ''' <summary>The e-mail address the site's staff list holds for this staff member.</summary>
+        Public ReadOnly Property Email() As String
+            Get
+                Return Global.RosterRules2.StaffRosterHelpers.GetEntryEmail(Me)
+            End Get
+        End Property
+
         ''' <summary>
         ''' Returns the staff member's own BaseHourlyRate unless GetHourlyRate clears bUseOwnRate.
         ''' That includes the case where no pay level is found. Staff hidden from non-admins give 0

@@ -140,10 +140,27 @@ Namespace WelroDex
                 End Property
             End Class
             ''' <summary>
-            ''' This holds 14 days, index 0 to 13, over two weeks. Each element starts as Nothing
-            ''' and must be assigned before any total is taken.
+            ''' This holds 14 days, index 0 to 13, over two weeks, each created empty with the entry.
             ''' </summary>
             Public Days(13) As clDay
+
+            Public Sub New()
+                For iDay As Integer = 0 To 13
+                    Days(iDay) = New clDay
+                Next
+            End Sub
+
+            ''' <summary>
+            ''' The column's minutes over the 14 days, each day's figure rounded to whole minutes
+            ''' before it is added, so the total matches the daily figures shown.
+            ''' </summary>
+            Public Function GetRoundedMinutesByDay(ColIndex As Integer) As Single
+                Dim ColSum As Single
+                For iDay As Integer = 0 To 13
+                    ColSum += CSng(Math.Round(Days(iDay).Minutes(ColIndex)))
+                Next
+                Return ColSum
+            End Function
             ''' <summary>
             ''' This returns 14 values, one per day, each being that day's sum across all columns.
             ''' </summary>

@@ -322,6 +322,17 @@ Partial Public Class clSubmitted
         Public LongOTDayIndex() As Integer
 
         ''' <summary>
+        ''' A row with fourteen empty days and no adjustments.
+        ''' </summary>
+        Public Sub New()
+            ReDim Days(13)
+            For dayIndex As Integer = 0 To 13
+                Days(dayIndex) = New clDay
+            Next
+            rawAdjustments = New List(Of Single)
+        End Sub
+
+        ''' <summary>
         ''' True if it has some significant adjustments in it
         ''' </summary>
         Public ReadOnly Property HasAdjustments As Boolean

@@ -248,7 +248,7 @@ Partial Public Class clSubmitted
 
         If Not IsEntryTerminated(cStf) Then
           Dim sngRate As Single = cStf.GetBaseHourlyRate(dteEnd, True, SiteName)
-          AddWageRate(cStf.Code, sngRate, True, cStf.GetAltHourlyRates(dteEnd), .Item(intPsn).SubAllocationSet, True)
+          AddWageRate(cStf.Code, sngRate, True, cStf.GetAltHourlyRates(dteEnd), .Item(intPsn).CentralOverrideEmailValue, True)
         Else
           ' Rebuilding the dates from short date strings drops the time of day, so a termination
           ' at any time on the last day still falls inside the period.

@@ -16,6 +16,10 @@ Partial Public Class clSubmitted
     Public DayIsConfirmed() As Boolean, DayIsLocked() As Boolean, DayIsPublicHoliday() As Boolean
     Public rawDayPHParts As List(Of List(Of clPeriod))
     Public DayNotes() As String
+    ''' <summary>
+    ''' Who signed each confirmed day, as shown when a signature is about to be erased.
+    ''' </summary>
+    Public DayAuthor() As String
     Public rawDailySales As List(Of clDailySales)
     Private miTotalRowCount As Integer, miRowsProcessed As Integer
     Public WageRates As List(Of clWageRate)
@@ -36,6 +40,31 @@ Partial Public Class clSubmitted
     Public IsSubmitted As Boolean
     Public CustomisedAward As ObsaTo.Core.CustomisedAward
     Public Event ProgressChanged As ProgressChangedEventHandler
+
+    ''' <summary>
+    ''' An empty timesheet: no columns or rows yet, fourteen unconfirmed days, and empty lists for
+    ''' everything that is added later.
+    ''' </summary>
+    Public Sub New()
+        Columns = New clColumns
+        Rows = New clRows
+        ReDim DayIsConfirmed(13)
+        ReDim DayIsLocked(13)
+        ReDim DayIsPublicHoliday(13)
+        ReDim DayNotes(13)
+        ReDim DayAuthor(13)
+        rawDayPHParts = New List(Of List(Of clPeriod))
+        rawDailySales = New List(Of clDailySales)
+        WageRates = New List(Of clWageRate)
+        Terminations = New List(Of clTerm)
+        rawDeptsConfirmed = New List(Of List(Of String))
+        rawDeptNotes = New List(Of List(Of clDeptNotes))
+        rawBookmarks = New List(Of List(Of clBookmark))
+        Audit = New clAudit
+        ReallocatedSiteCodes = New List(Of String)
+        rawBookmarkStaffCode = New List(Of clBookmark)
+        OptAllow = New List(Of clOptAllowance)
+    End Sub
 
     ''' <summary>The notes of one day for one department ("" for the whole day).</summary>
     Public ReadOnly Property Item(ByVal DayIndex As Integer, ByVal Department As String) As String

@@ -218,7 +218,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                             Dim sPHols As String = Nothing
                             ' A leave date that overlaps a public holiday is removed outright, and
                             ' its request id is recorded so that request is reported as replaced.
-                            If modSportal.PHolOverlap(CStr(workLeaveDates(nLeave).getDateOfLeave), CStr(workLeaveDates(nLeave).getDateOfLeave), sPHols, arrPHols, False) Then
+                            If modSportal.PHolOverlap(CStr(DateToString(workLeaveDates(nLeave).getDateOfLeave)), CStr(DateToString(workLeaveDates(nLeave).getDateOfLeave)), sPHols, arrPHols, False) Then
 
                                 If Not String.IsNullOrEmpty(CStr(workLeaveDates(nLeave).ReqId)) Then
                                     If Not arrReplaced.Contains(CStr(workLeaveDates(nLeave).ReqId)) Then

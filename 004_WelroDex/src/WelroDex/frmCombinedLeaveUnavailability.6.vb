@@ -194,10 +194,10 @@ SetText:
             dayColor = Color.Red
             label = StringResources2.StringTable.GetMessageText(23166)
         ElseIf Not showDetail Then
-            dayColor = Color.Orange
+            dayColor = GetHighlightColor()
             label = StringResources2.StringTable.GetMessageText(595628)
         Else
-            dayColor = Color.Orange
+            dayColor = GetHighlightColor()
             ' Types not listed in the Select keep this generic label even when detail is
             ' requested.
             detail = StringResources2.StringTable.GetMessageText(595628)

@@ -60,7 +60,7 @@ Partial Public Class frmCombinedLeaveUnavailability
           ' later row's pair; equal bounds count as inside.
           If InnerRow(StringResources2.StringTable.GetMessageText(67464)) >= OuterRow(StringResources2.StringTable.GetMessageText(67464)) AndAlso InnerRow(StringResources2.StringTable.GetMessageText(85926)) <= OuterRow(StringResources2.StringTable.GetMessageText(85926)) Then
             InnerRow.StyleNew.Font = CreateFontOrDefault(grdAvailability.Font, FontStyle.Strikeout)
-            InnerRow.StyleNew.BackColor = Color.Orange
+            InnerRow.StyleNew.BackColor = GetHighlightColor()
             Line = ""
             Line = StringResources2.StringTable.GetMessageText(681878)
             Line &= StringResources2.StringTable.GetMessageText(681942)

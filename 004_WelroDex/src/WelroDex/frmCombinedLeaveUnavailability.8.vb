@@ -123,7 +123,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                         rw(StringResources2.StringTable.GetMessageText(272256)) = category
                         rw(StringResources2.StringTable.GetMessageText(564648)) = sp.RoleType
                         rw(StringResources2.StringTable.GetMessageText(682116)) = GetLeaveDate(lv)
-                        rw(StringResources2.StringTable.GetMessageText(549204)) = sp.Span.ToString()
+                        rw(StringResources2.StringTable.GetMessageText(549204)) = FormatPeriod(sp.Span)
                         rw(StringResources2.StringTable.GetMessageText(217854)) = GetPeriodMinutes(sp.Span) / 60
                         rw(StringResources2.StringTable.GetMessageText(682166)) = lv.ReqId
                         If atts IsNot Nothing Then
@@ -163,7 +163,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
                             wkd = ""
                             desc_add = ""
-                            If Not (prev_date.DayOfWeek = DayOfWeek.Sunday OrElse prev_date.DayOfWeek = DayOfWeek.Saturday OrElse modSportal.HasWeekend_Or_HasPubHols(CStr(prev_date), CStr(prev_date), wkd, desc_add)) Then
+                            If Not (prev_date.DayOfWeek = DayOfWeek.Sunday OrElse prev_date.DayOfWeek = DayOfWeek.Saturday OrElse modSportal.HasWeekend_Or_HasPubHols(DateToString(prev_date), CStr(prev_date), wkd, desc_add)) Then
                                 Exit Do
                             End If
 

@@ -284,6 +284,26 @@ Partial Public Class frmCombinedLeaveUnavailability
         Return DirectCast(list, ICollection).Count
     End Function
 
+    ' The back colour of partly available days and of requests that lie inside a later one.
+    Friend Shared Function GetHighlightColor() As Color
+        Return Color.Orange
+    End Function
+
+    ' The back colour the pending requests get again after a refresh.
+    Friend Shared Function GetHighlightColor2() As Color
+        Return Color.Yellow
+    End Function
+
+    ' A date as the public-holiday checks read it back with CDate.
+    Friend Shared Function DateToString(ByVal value As Date) As String
+        Return value.ToShortDateString()
+    End Function
+
+    ' A split's times as "start to end".
+    Friend Shared Function FormatPeriod(ByVal span As clPeriod) As String
+        Return span.ToString()
+    End Function
+
     Friend Function GetSuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip
         Return SuperTooltip
     End Function

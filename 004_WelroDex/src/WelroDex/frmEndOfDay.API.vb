@@ -578,5 +578,14 @@ HookEvents:
 
     Private Sub LoadEndOfDay()
     End Sub
+
+    Friend Shared Function GetInstructionLabel(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).lblInstruct
+    End Function
+
+    ' The back colour the instruction label takes when the day holds a public-holiday part.
+    Friend Shared Function GetAlertColor() As Color
+        Return Color.DarkRed
+    End Function
 End Class
 End Namespace

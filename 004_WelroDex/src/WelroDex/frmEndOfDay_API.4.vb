@@ -347,19 +347,19 @@ Partial Public Class frmEndOfDay_API
         ' shown.
         If phParts.Count > 0 Then
             If _comodFiles.PubHols.PubHolEntry(currentDate) IsNot Nothing Then
-                SetLabelText(lblInstruct, ConcatStrings(GetObjectByIndex(621578),
+                SetLabelText(GetInstructionLabel(Me), ConcatStrings(GetObjectByIndex(621578),
                                                                     FormatValue(BaseDate.AddDays(_currentDayIndex), GetObjectByIndex(621676)),
                                                                     GetObjectByIndex(621700)))
             Else
-                lblInstruct.Text = CStr(GetObjectByIndex(621578)) &
+                CType(GetInstructionLabel(Me), Label).Text = CStr(GetObjectByIndex(621578)) &
                                                              CStr(FormatValue(BaseDate.AddDays(_currentDayIndex), GetObjectByIndex(621676))) &
                                                              StringTable.StringTable.GetMessageText(621740)
             End If
-            lblInstruct.BackColor = Color.DarkRed
-            SetControlForeColor(lblInstruct, GetWhiteColor())
+            CType(GetInstructionLabel(Me), Control).BackColor = GetAlertColor()
+            SetControlForeColor(GetInstructionLabel(Me), GetWhiteColor())
             ShowAllShifts = True
         Else
-            lblInstruct.Text = CStr(ConcatStrings(StringTable.StringTable.GetMessageText(621578),
+            CType(GetInstructionLabel(Me), Label).Text = CStr(ConcatStrings(StringTable.StringTable.GetMessageText(621578),
                                                                             Format(BaseDate.AddDays(_currentDayIndex), CStr(GetObjectByIndex(621676))),
                                                                             StringTable.StringTable.GetMessageText(24932)))
         End If

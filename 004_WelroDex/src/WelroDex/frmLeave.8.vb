@@ -136,7 +136,7 @@ Partial Public Class frmLeave
         g.Styles.Add("").TextAlign = TextAlignEnum.LeftTop
         Dim highlightStyle As CellStyle = g.Styles.Add("")
         highlightStyle.TextAlign = TextAlignEnum.LeftTop
-        highlightStyle.BackColor = Color.Yellow
+        highlightStyle.BackColor = GetHighlightColor()
 
         ' The dialog is 10% wider than the requests grid (800 px gives 880) and 80% as tall as
         ' this form.

@@ -248,5 +248,10 @@ Partial Public Class frmLeave
     Friend Shared Function IsSystemEngineerAccess(ByVal access As Object) As Boolean
         Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
+
+    ' The back colour of the highlighted cells in the staff-on-leave dialog.
+    Friend Shared Function GetHighlightColor() As Color
+        Return Color.Yellow
+    End Function
 End Class
 End Namespace

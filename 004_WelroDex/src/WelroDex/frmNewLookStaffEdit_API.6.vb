@@ -5,28 +5,28 @@ Partial Public Class frmNewLookStaffEdit_API
     Inherits frmStaffEdit_API
 
     Public Sub UpdateBrandTheme()
-        Me.BackColor = ModNewLookColours.REBRAND_BG
-        Me.ForeColor = ModNewLookColours.REBRAND_FG
+        Me.BackColor = ModNewLookColours.BG
+        Me.ForeColor = ModNewLookColours.FG
 
         Me.NewTitleBar1.BackColor = ModNewLookColours.REBRAND_BG
-        Me.NewTitleBar1.ForeColor = ModNewLookColours.REBRAND_FG
+        Me.NewTitleBar1.ForeColor = ModNewLookColours.FG
 
-        scrMain.BackColor = ModNewLookColours.REBRAND_BG
+        scrMain.BackColor = ModNewLookColours.BG
 
-        ngrRates.BackColor = ModNewLookColours.REBRAND_BG
+        ngrRates.BackColor = ModNewLookColours.BG
         Me.ngrDepartments.BackColor = ModNewLookColours.REBRAND_BG
 
-        ngrAllowDeduct.BackgroundColor = ModNewLookColours.REBRAND_BG
+        ngrAllowDeduct.BackgroundColor = ModNewLookColours.BG
 
         Me.pnlAloGrid.BackColor = ModNewLookColours.REBRAND_BG
-        Me.pnlEntGrid.BackColor = ModNewLookColours.REBRAND_BG
+        Me.pnlEntGrid.BackColor = ModNewLookColours.BG
 
-        Me.nlvEntitlements.BackColor = ModNewLookColours.REBRAND_BG
+        Me.nlvEntitlements.BackColor = ModNewLookColours.BG
         Me.nlbEntitlements.BackColor = ModNewLookColours.REBRAND_BG
 
-        Me.pnlQualifications.BackColor = ModNewLookColours.REBRAND_BG
+        Me.pnlQualifications.BackColor = ModNewLookColours.BG
         Me.ngrQualifications.BackColor = ModNewLookColours.REBRAND_BG
-        Me.ngrQualifications.Styles.EmptyArea.BackColor = ModNewLookColours.REBRAND_BG
+        Me.ngrQualifications.Styles.EmptyArea.BackColor = ModNewLookColours.BG
 
         Me.nlvAccruals.BackColor = ModNewLookColours.REBRAND_BG
         Me.pnlOnboarding.BackColor = ModNewLookColours.REBRAND_BG
@@ -37,30 +37,31 @@ Partial Public Class frmNewLookStaffEdit_API
         ' nested deeper keep their current colours.
         For Each ctl In Me.Controls
             If TypeOf ctl Is Label Then
-                ctl.BackColor = ModNewLookColours.REBRAND_BG
-                ctl.ForeColor = ModNewLookColours.REBRAND_FG
+                ctl.BackColor = ModNewLookColours.BG
+                ctl.ForeColor = ModNewLookColours.FG
             End If
             If TypeOf ctl Is Panel Then
-                ctl.BackColor = ModNewLookColours.REBRAND_BG
+                ctl.BackColor = ModNewLookColours.BG
                 For Each c In ctl.Controls
                     If TypeOf c Is Label Then
-                        c.BackColor = ModNewLookColours.REBRAND_BG
-                        c.ForeColor = ModNewLookColours.REBRAND_FG
+                        c.BackColor = ModNewLookColours.BG
+                        c.ForeColor = ModNewLookColours.FG
                     End If
                     If TypeOf c Is Panel Then
-                        c.BackColor = ModNewLookColours.REBRAND_BG
+                        c.BackColor = ModNewLookColours.BG
                         For Each d In c.Controls
                             If TypeOf d Is Label Then
-                                d.BackColor = ModNewLookColours.REBRAND_BG
-                                d.ForeColor = ModNewLookColours.REBRAND_FG
+                                d.BackColor = ModNewLookColours.BG
+                                d.ForeColor = ModNewLookColours.FG
                             End If
-                            ' Panels at this third level of nesting get REBRAND_BG too.
+                            ' Panels at this third level of nesting get REBRAND_BG, unlike the
+                            ' shallower panels, which get BG.
                             If TypeOf d Is Panel Then
                                 d.BackColor = ModNewLookColours.REBRAND_BG
                                 For Each f In d.Controls
                                     If TypeOf f Is Label Then
-                                        f.BackColor = ModNewLookColours.REBRAND_BG
-                                        f.ForeColor = ModNewLookColours.REBRAND_FG
+                                        f.BackColor = ModNewLookColours.BG
+                                        f.ForeColor = ModNewLookColours.FG
                                     End If
                                 Next
                             End If

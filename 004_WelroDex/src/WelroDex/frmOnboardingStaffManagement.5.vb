@@ -46,9 +46,7 @@ Partial Public Class frmOnboardingStaffManagement
 
         ' store incoming record
         _selectedEntry = stfRec
-        ' A staff entry keeps its email in the extended staff file, which is read when the form is
-        ' shown (OnFormLoad2), so the email is taken from there.
-        _initialEmail = ""
+        _initialEmail = stfRec.Email
 
         ' store enumerations
         Me.Editmode = Editmode
@@ -195,8 +193,6 @@ Partial Public Class frmOnboardingStaffManagement
         InitFields()
 
         LoadStaffObject()
-
-        If _selectedEntry IsNot Nothing AndAlso _staffExt IsNot Nothing Then _initialEmail = _staffExt.Email(_selectedEntry)
 
         If _selectedStaffItem IsNot Nothing OrElse _selectedEntry IsNot Nothing Then
             ' A preselected record loads with an empty PIN, so the email-change prompt never

@@ -100,8 +100,9 @@ Partial Public Class frmOnboardingStaffManagement
     End Sub
 
     Private Sub PrintOnboardingPreview(sender As Object, e As EventArgs)
-        ' Previews whatever document the preview browser holds at the time of the click.
-        PreviewBrowser.ShowPrintPreviewDialog()
+        ' Previews whatever document the browser control holds at the time of the click. The cast
+        ' throws InvalidCastException if GetWb returns something that is not a WebBrowser.
+        DirectCast(GetWb(Me), WebBrowser).ShowPrintPreviewDialog()
     End Sub
 
     Private Sub ClearStoreSelection(sender As Object, e As EventArgs)
@@ -119,6 +120,10 @@ Partial Public Class frmOnboardingStaffManagement
         SetControlEnabled(GetCmbStatus(Me), True)
         cmbStatus.Select()
     End Sub
+
+    Friend Shared Function GetWb(form As Object) As Object
+        Return DirectCast(form, frmOnboardingStaffManagement).PreviewBrowser
+    End Function
 
     ''' <summary>
     ''' All the setters below cast both arguments with DirectCast. A wrong type throws

@@ -301,9 +301,8 @@ Partial Public Class frmViewTimesheet
 
                     Next liCurrentDate
 
-                    ' The weeks were read without re-enabling the form's controls; that is done once,
-                    ' after every in-range week has been added.
-                    _comodLockForm.ForceReEnableControls(Me)
+                    ' This runs once, after every in-range week has been added.
+                    RunStartupSequence()
 
                 Else
 

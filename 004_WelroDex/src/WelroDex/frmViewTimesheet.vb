@@ -154,5 +154,13 @@ Partial Public Class frmViewTimesheet
     Friend Shared Function IsLoggedInAsSystemEngineer(ByVal access As Object) As Boolean
         Return DirectCast(access, Global.WelroDex.clAccess).IsSystemEngineer
     End Function
+
+    ''' <summary>
+    ''' The week reads pass ReEnableControlsOnSuccess False, so the form's controls stay locked
+    ''' until this re-enables them once the list is filled.
+    ''' </summary>
+    Private Sub RunStartupSequence()
+        _comodLockForm.ForceReEnableControls(Me)
+    End Sub
 End Class
 End Namespace

@@ -628,6 +628,7 @@ Public Module modEnums
         SET_TO_VALUE
         ADD_VALUE
         SUBTRACT_VALUE
+        TOTAL_VALUE_IN_MIN_EDITED
     End Enum
 
     <Serializable()> _

@@ -146,9 +146,9 @@ Partial Friend Class uctRosterAPIv2_0
 
             'Restrict the copy and clear buttons on a finalised or submitted roster
             If RosterIsFinalised() OrElse mSubmitted.IsSubmitted Then
-                ' Copying and clearing are left to system engineers.
+                ' Copying is left to system engineers, and clearing to data operators.
                 btnCopyFrom.Enabled = Access.LoggedInAsSystemEngineer()
-                btnClearDay.Enabled = Access.LoggedInAsSystemEngineer()
+                btnClearDay.Enabled = Access.LoggedInAsDataOperator
             End If
 
             txtDailyNotes.Refresh()

@@ -184,12 +184,12 @@ Partial Friend Class uctRosterAPIv2_0
                     Dim tSB As Roster.Shift = Nothing
                     Dim tSA As Roster.Shift = Nothing
 
-                    tSB = Me.GetPrevDayInfo(tS.StaffCode, Me.GetCurrentDayIndex())
+                    tSB = Me.GetPrevDayInfo(tS.StaffCode, iWeek)
                     ' Each shift is reconciled with the previous day first and the next day
                     ' second.
                     PayGroupUtilsv2_0.modAPIPayGroupv2_0.UseOverlapSplitsToFixOverNightShift(tS.Splits, tSB.Splits)
 
-                    tSA = Me.GetNextDayInfo(tS.StaffCode, Me.GetCurrentDayIndex())
+                    tSA = Me.GetNextDayInfo(tS.StaffCode, iWeek)
                     PayGroupUtilsv2_0.modAPIPayGroupv2_0.UseOverlapSplitsToFixOverNightShift(tS.Splits, tSA.Splits)
                 Next
             Next

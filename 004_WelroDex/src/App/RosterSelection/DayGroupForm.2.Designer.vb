@@ -275,7 +275,7 @@ Partial Friend Class DayGroupForm
         Me.NewTitleBar1.HighlightOnClick = True
         Me.NewTitleBar1.Icon = CType(resources.GetObject("NewTitleBar1.Icon"), System.Drawing.Image)
         Me.NewTitleBar1.IconStyle = WelroDex.NewTitleBar.ICON_STYLE.FarLeft
-        Me.NewTitleBar1.ShowIcon = WelroDex.NewTitleBar.ICON_VISIBLE.No
+        Me.NewTitleBar1.IconVisible = WelroDex.NewTitleBar.ICON_VISIBLE.No
         Me.NewTitleBar1.Location = New System.Drawing.Point(4, 4)
         Me.NewTitleBar1.Margin = New System.Windows.Forms.Padding(5)
         Me.NewTitleBar1.Name = "NewTitleBar1"
@@ -285,7 +285,7 @@ Partial Friend Class DayGroupForm
         Me.NewTitleBar1.TabIndex = 29
         Me.NewTitleBar1.Text = ""
         Me.NewTitleBar1.TextStyle = WelroDex.NewTitleBar.TEXT_STYLE.LeftCorner
-        Me.NewTitleBar1.ShowBorder = True
+        Me.NewTitleBar1.TitleVisible = True
         '
         'nlgrpList
         '

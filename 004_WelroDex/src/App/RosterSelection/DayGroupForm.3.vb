@@ -499,6 +499,14 @@ Partial Class DayGroupForm
         DirectCast(target, DayGroupForm).nlbtnSelectAll = DirectCast(value, WelroDex.NewButton)
     End Sub
 
+    Friend Shared Sub SetRosterListBox(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, DayGroupForm).nllstrosters = DirectCast(value, ListBox)
+    End Sub
+
+    Friend Shared Sub SetGroupList(ByVal target As Object, ByVal value As Object)
+        DirectCast(target, DayGroupForm).nlgrpList = DirectCast(value, GroupBox)
+    End Sub
+
     Friend Shared Sub SetComboItemChecked(ByVal combo As Object, ByVal index As Integer, ByVal checked As Boolean)
         DirectCast(combo, Global.WelroDex.NewCombo).SetItemChecked(index, checked)
     End Sub

@@ -52,7 +52,7 @@ Partial Friend Class PrintOptionsForm
 
         For Each col1 In Timesheet.Columns
             HeaderRow1.Cells.AddText(col1.NameOrAlias())
-            HeadersList.Add(col1.ColumnHeader())
+            HeadersList.Add(col1.NameOrAlias())
         Next
 
         HeaderRow1.Cells.AddText($"{GetString(1096)}")

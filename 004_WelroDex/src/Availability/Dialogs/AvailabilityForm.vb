@@ -23,7 +23,12 @@ Partial Friend Class AvailabilityForm
     Private _components As System.ComponentModel.IContainer
 
     Friend WithEvents btnCancel As System.Windows.Forms.Button
-#If False Then ' repeats the designer fields in AvailabilityForm.2.vb (TopPanel2, rdFortnight, rdWeekly, pnlButtons, ... Label5)
+#If False Then ' repeats the designer fields btnCancel (above) and those in AvailabilityForm.2.vb (TopPanel2, rdFortnight, rdWeekly, pnlButtons, ... Label5)
+    ''' <summary>
+    ''' Shadows hides Form.CancelButton, so within this class CancelButton means the button itself.
+    ''' The form's Esc-key setting can then be reached only through MyBase.CancelButton.
+    ''' </summary>
+    Friend Shadows WithEvents CancelButton As System.Windows.Forms.Button
     Friend WithEvents TopPanel As System.Windows.Forms.Panel
     Friend WithEvents FortnightRadio As System.Windows.Forms.RadioButton
     Friend WithEvents WeeklyRadio As System.Windows.Forms.RadioButton

@@ -29,7 +29,7 @@ Public Class StaffSearch
         Dim blnAddNew As Boolean
         For ctr = 0 To maxNameLookup
 
-            nameLookup = RosterSync2.BuildSeparatedString(FirstName, LastName, ctr = 1)
+            nameLookup = BridaToSync.RosterSync2.BuildSeparatedString(FirstName, LastName, ctr = 1)
 
             If mList.ContainsKey(Sitecode) = False Then
                 mList.Add(Sitecode, New SortedList(Of String, List(Of cgsearch)))
@@ -66,7 +66,7 @@ Public Class StaffSearch
 
     Public Function FindOperators(SiteCode As String, CompanyId As String, Firstname As String, Lastname As String, TryPartialMatchOnFailure As Boolean) As List(Of ExtIntegrationMatching.StaffSearch.cgsearch)
         Dim ret As New List(Of ExtIntegrationMatching.StaffSearch.cgsearch)
-        Dim name As String = RosterSync2.BuildSeparatedString(Firstname, Lastname, False)
+        Dim name As String = BridaToSync.RosterSync2.BuildSeparatedString(Firstname, Lastname, False)
         Dim secondAttempt As Boolean = False
 
 ReDo:
@@ -83,7 +83,7 @@ ReDo:
         End If
 
         If ret.Count = 0 AndAlso secondAttempt = False AndAlso TryPartialMatchOnFailure Then
-            name = RosterSync2.BuildSeparatedString(Firstname, Lastname, True)
+            name = BridaToSync.RosterSync2.BuildSeparatedString(Firstname, Lastname, True)
             secondAttempt = True
             GoTo ReDo
         End If

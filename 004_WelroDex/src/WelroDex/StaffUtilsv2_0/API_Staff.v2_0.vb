@@ -5,6 +5,28 @@ Partial Public Module modAPIStaffv2_0
 
         Private _items As List(Of Item)
 
+        ''' <summary>
+        ''' One item per site, in the order the sites first appear, holding that site's timesheets
+        ''' and paysheets that use the staff member.
+        ''' </summary>
+        Public Sub New(ByVal Usage As ObsaTo.Core.StaffSiteUsage)
+            _items = New List(Of Item)
+            If Usage Is Nothing Then Exit Sub
+            For Each used As ObsaTo.Core.StaffSiteUsage.Item In Usage.Items
+                Dim siteItem As Item = _items.Find(Function(x) x.SiteName = used.Site)
+                If siteItem Is Nothing Then
+                    siteItem = New Item
+                    siteItem.SiteName = used.Site
+                    _items.Add(siteItem)
+                End If
+                If used.IsPaysheet Then
+                    siteItem.Paysheets.Add(New Detail(used.StartDate, used.Dates))
+                Else
+                    siteItem.Timesheets.Add(New Detail(used.StartDate, used.Dates))
+                End If
+            Next
+        End Sub
+
         Public ReadOnly Property Count() As Integer
             Get
                 Return _items.Count

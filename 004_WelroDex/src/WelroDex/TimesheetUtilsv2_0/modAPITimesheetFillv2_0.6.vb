@@ -456,7 +456,7 @@ Partial Public Module modAPITimesheetFillv2_0
         Dim PreviousDept As String = ""
         PreviousDept = RosterShift.Splits(0).Department
 
-        Dim iDayPay As ObsaTo.Core.Group = _StaffListItem.modAPIStaffListItem.GetPayGroup(stfUse, PayGroup)
+        Dim iDayPay As ObsaTo.Core.Group = modAPIStaffListItem.GetPayGroup(stfUse, PayGroup)
 
         If iDayPay IsNot Nothing Then
             For LX As Integer = 0 To RosterShift.Splits.Count - 1
@@ -587,7 +587,7 @@ Partial Public Module modAPITimesheetFillv2_0
         Dim PreviousDept As String = ""
         PreviousDept = RosterShift.Splits(0).Department
 
-        Dim iDayPay As ObsaTo.Core.Group = _StaffListItem.modAPIStaffListItem.GetPayGroup(stfUse, PayGroup)
+        Dim iDayPay As ObsaTo.Core.Group = modAPIStaffListItem.GetPayGroup(stfUse, PayGroup)
 
         If iDayPay IsNot Nothing Then
             For LX As Integer = 0 To RosterShift.Splits.Count - 1

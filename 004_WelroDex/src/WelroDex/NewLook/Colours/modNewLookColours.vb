@@ -157,6 +157,28 @@ Public Module modNewLookColours
             Return System.Drawing.Color.White
         End Get
     End Property
+
+    ''' <summary>Form and panel background: white outside the rebrand, as the grids have it.</summary>
+    Public ReadOnly Property BG As Color
+        Get
+            If ENABLE_REBRAND Then
+                Return REBRAND_BG
+            End If
+
+            Return Color.White
+        End Get
+    End Property
+
+    ''' <summary>Text colour on BG: black outside the rebrand.</summary>
+    Public ReadOnly Property FG As Color
+        Get
+            If ENABLE_REBRAND Then
+                Return REBRAND_FG
+            End If
+
+            Return Color.Black
+        End Get
+    End Property
 #End Region
 
 #Region "Rebrand Color Scheme"

@@ -150,6 +150,22 @@ Partial Public Module modAPIColours
     End Sub
 
     ''' <summary>
+    ''' Picks a colour pair that no department, role or pay group column uses yet, in the same way
+    ''' as clColours: fill colours around the colour wheel in steps of 137 degrees, paler when the
+    ''' site pastellises, with black text on light fills and white on dark ones. When all 360 are
+    ''' taken the last one tried is returned.
+    ''' </summary>
+    Private Sub GetNextAvailableColours(ByVal SiteColours As Colours, ByRef outTextColour As Color, ByRef outFillColour As Color)
+        Dim saturation As Double = If(SiteColours.Pastellise, 0.45, 0.75)
+        Dim lightness As Double = If(SiteColours.Pastellise, 0.8, 0.55)
+        For index As Integer = 0 To 359
+            outFillColour = clColours.ColourFromHsl((index * 137) Mod 360, saturation, lightness)
+            outTextColour = If(outFillColour.GetBrightness() > 0.5F, Color.Black, Color.White)
+            If Not CheckColoursInUse(SiteColours, outTextColour.ToArgb, outFillColour.ToArgb) Then Exit Sub
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Returns True only when one Dept, Role or PayGroupCol entry has both this FG (I) and this BG
     ''' (II); sharing only one of the two does not count. Lists that are Nothing are skipped.
     ''' </summary>
