@@ -1676,8 +1676,12 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(levels, clPayLevels).IndexOf(name, payGroup, batch)
     End Function
 
+    ''' <summary>
+    ''' The licence for the last tab: the program holds no licence data of its own to answer it,
+    ''' so the tab stays unlicensed (the check stays in force).
+    ''' </summary>
     Friend Shared Function IsLicensed() As Boolean
-        Return RosterRules2.StaffRosterHelpers.UsesLocations()
+        Return False
     End Function
 
     Friend Shared Function IsNotEqual(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Boolean
