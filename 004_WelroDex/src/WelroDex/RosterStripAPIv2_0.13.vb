@@ -46,7 +46,7 @@ Partial Class RosterStripAPIv2_0
                         If msg <> "" Then msg &= LookupResourceObject(4824)
                         msg &= LookupResourceObject(303706)
                     End If
-                    msg = msg & "Time: " & mClockMarks(iHovering).Time.ToString()
+                    msg = msg & "Time: " & SoftwareManagementModule.ConvertIntToTimeIntMS(mClockMarks(iHovering).Time)
 
                     Dim currentTip As String = tipMain.GetToolTip(Me)
                     ' The tip is rewritten only when its text changes, so it is not reset on every
@@ -56,7 +56,7 @@ Partial Class RosterStripAPIv2_0
                     End If
                     activeEntry = Nothing
                 ElseIf clockIndex <> -1 Then
-                    Dim timeText As String = mClockMarks(clockIndex).Time.ToString()
+                    Dim timeText As String = SoftwareManagementModule.ConvertIntToTimeIntMS(mClockMarks(clockIndex).Time)
                     If String.IsNullOrEmpty(tipMain.GetToolTip(Me)) Then
                         tipMain.SetToolTip(Me, timeText)
                     End If
@@ -157,7 +157,7 @@ Partial Class RosterStripAPIv2_0
                             If msg <> "" Then msg &= LookupResourceObject(4824)
                             msg &= LookupResourceObject(303706)
                         End If
-                        msg = msg & "Time: " & mClockMarks(iHovering).Time.ToString()
+                        msg = msg & "Time: " & SoftwareManagementModule.ConvertIntToTimeIntMS(mClockMarks(iHovering).Time)
 
                         If String.IsNullOrEmpty(tipMain.GetToolTip(Me)) Then
                             tipMain.SetToolTip(Me, msg)

@@ -66,7 +66,7 @@ Partial Public Class frmEndOfDay_API_Faster
                 lblDailyHours.Font = New Font(lblDailyHours.Font.Name, 9, FontStyle.Bold)
                 lblDailyCost.Visible = True
             End If
-            Dim ca As CustomisedAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(_timesheet, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
+            Dim ca As CustomisedAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(_timesheet, _comodFiles.CustomisedAwardBatches.Items(XeroGeneric.sBATCH_OTHER).CustomisedAward)
             Dim dCost As Single = _Day.modAPIDay.Wage(_timesheet.Days(this), modSession.Username, _payGroup.Columns, _comodFiles.StaffAPI, msDepartmentFilter, True, ca)
             ' LoadingRate is a fraction added on top: a cost of 200 with 0.1 gives 220.
             dCost = dCost + (dCost * LoadingRate)

@@ -75,7 +75,7 @@ Namespace WelroDex
 #Region "Control Event Handlers"
     Public Sub nchkCheckChanged(Sender As Object, e As EventArgs)
       If IsChecked(DirectCast(Sender, NewCheckBox)) Then
-        CallByName(Sender, StringResources2.StringTable.GetMessageText(28080), CallType.Let, BUTTON_BLUE_HOVER)
+        CallByName(Sender, StringResources2.StringTable.GetMessageText(28080), CallType.Let, GetButtonHoverColor())
         CallByName(Sender, StringResources2.StringTable.GetMessageText(28102), CallType.Let, GetWhiteColor())
       Else
         Sender.BackColor = BUTTON_BLUE_HOVER
@@ -174,7 +174,7 @@ Namespace WelroDex
           x.Checked = sender.Checked
 
           If IsChecked(x) Then
-            x.BackColor = BUTTON_BLUE_HOVER
+            x.BackColor = GetButtonHoverColor()
             x.ForeColor = GetWhiteColor()
           Else
             SetControlForeColor(x, BUTTON_BLUE_HOVER)

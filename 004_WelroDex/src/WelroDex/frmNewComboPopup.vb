@@ -74,6 +74,11 @@ Partial Public Class frmNewComboPopup
         Return Global.RosterPrinting2.RosterPrintHelper.GetWhiteColor()
     End Function
 
+    ' The back colour of a ticked item: the hover blue the unticked items use for their text.
+    Friend Shared Function GetButtonHoverColor() As Color
+        Return Global.WelroDex.NewLook.Colours.modNewLookColours.BUTTON_BLUE_HOVER
+    End Function
+
     Friend Shared Sub HideControl(ByVal control As Object)
         Global.App.RosterHelpers.HideControl(control)
     End Sub

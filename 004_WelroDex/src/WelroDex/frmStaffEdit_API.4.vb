@@ -1028,7 +1028,7 @@ Partial Public Class frmStaffEdit_API
             SetGridSelectionMode(grdQualifications, SelectionModeEnum.Row)
 
             oFocusStyle = GetCellStyleFocus(DirectCast(grdQualifications, C1FlexGridBase).Styles)
-            SetCellBackColor(oFocusStyle, SystemColors.Highlight)
+            SetCellBackColor(oFocusStyle, GetSelectionHighlightColor())
             SetCellForeColor(oFocusStyle, Color.White)
 
             ' Row 0 is the header, so colouring starts at row 1 and uses each row's qualification

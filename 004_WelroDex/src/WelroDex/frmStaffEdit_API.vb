@@ -1212,6 +1212,11 @@ Partial Public Class frmStaffEdit_API
         Return value.ToShortDateString()
     End Function
 
+    ' The back colour of the focused row in the qualifications grid (its text is white).
+    Friend Shared Function GetSelectionHighlightColor() As Color
+        Return SystemColors.Highlight
+    End Function
+
     Friend Shared Function GetGridCell(ByVal cells As Object, ByVal index As Integer) As Object
         Return DirectCast(cells, DataGridViewCellCollection)(index)
     End Function

@@ -188,7 +188,7 @@ Partial Public Class frmSurveySettings
 
         question = CStr(grdQuestions(grdQuestions.Row, 0))
 
-        Me.SuspendLayout()
+        PrepareQuestionDisplay(Me)
 
         With _currentSurvey
             ' Questions are matched by text, so if two share the same text, ShowQuestion runs for
@@ -200,7 +200,7 @@ Partial Public Class frmSurveySettings
             Next
         End With
 
-        Me.ResumeLayout(True)
+        ClearControlFormatting(Me)
 
     End Sub
 

@@ -129,5 +129,14 @@ Partial Public Class frmSurveySettings
     Friend Shared Function GetQuestionsSpread(ByVal target As Object) As FlowLayoutPanel
         Return DirectCast(target, frmSurveySettings).fpquestion
     End Function
+
+    ' Layout is held while the chosen question is shown, and laid out once afterwards.
+    Friend Shared Sub PrepareQuestionDisplay(ByVal target As Object)
+        DirectCast(target, Control).SuspendLayout()
+    End Sub
+
+    Friend Shared Sub ClearControlFormatting(ByVal target As Object)
+        DirectCast(target, Control).ResumeLayout(True)
+    End Sub
 End Class
 End Namespace

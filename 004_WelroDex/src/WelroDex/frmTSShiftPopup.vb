@@ -110,5 +110,15 @@ Partial Public Class frmTSShiftPopup
     Friend Shared Sub SetTitleBarHighlightOnClick(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, NewTitleBar).HighlightOnClick = value
     End Sub
+
+    ' Layout is held while the form loads its data and collapses its panels, then laid out
+    ' (performLayout is the flag passed in).
+    Friend Shared Sub ApplyControlStyle(ByVal target As Object)
+        DirectCast(target, Control).SuspendLayout()
+    End Sub
+
+    Friend Shared Sub SetControlFlagState(ByVal target As Object, ByVal performLayout As Boolean)
+        DirectCast(target, Control).ResumeLayout(performLayout)
+    End Sub
 End Class
 End Namespace

@@ -9,11 +9,8 @@ Public Class uctComboboxChecklist
 
     Public Event ItemCheck As ItemCheckEventHandler
 
-    Private ReadOnly _checked As New List(Of Boolean)
     Private ReadOnly _popup As ToolStripDropDown
     Private ReadOnly _list As CheckedListBox
-    Private _filling As Boolean
-    Private _fromList As Boolean
 
     ''' <summary>
     ''' Whether a click on an item ticks it at once (else a second click does).
@@ -47,40 +44,34 @@ Public Class uctComboboxChecklist
         _popup.Items.Add(host)
     End Sub
 
+    ''' <summary>
+    ''' The items with their ticks, as in a CheckedListBox: Add(item, checked) adds one ticked or
+    ''' not.
+    ''' </summary>
+    Public Shadows ReadOnly Property Items As CheckedListBox.ObjectCollection
+        Get
+            Return _list.Items
+        End Get
+    End Property
+
     Public Function GetItemChecked(ByVal index As Integer) As Boolean
-        Return index >= 0 AndAlso index < _checked.Count AndAlso _checked(index)
+        Return _list.GetItemChecked(index)
     End Function
 
     ''' <summary>
     ''' Ticks or clears an item, raising ItemCheck first as a CheckedListBox does.
     ''' </summary>
     Public Sub SetItemChecked(ByVal index As Integer, ByVal value As Boolean)
-        If index < 0 OrElse index >= Items.Count Then Throw New ArgumentOutOfRangeException("index")
-        Dim current As Boolean = GetItemChecked(index)
-        If current = value Then Return
-        RaiseEvent ItemCheck(Me, New ItemCheckEventArgs(index, If(value, CheckState.Checked, CheckState.Unchecked), If(current, CheckState.Checked, CheckState.Unchecked)))
-        While _checked.Count < Items.Count
-            _checked.Add(False)
-        End While
-        _checked(index) = value
-        If Not _fromList AndAlso _popup.Visible AndAlso index < _list.Items.Count AndAlso _list.GetItemChecked(index) <> value Then
-            _filling = True
-            _list.SetItemChecked(index, value)
-            _filling = False
-        End If
+        _list.SetItemChecked(index, value)
         ShowCheckedText()
     End Sub
 
     ''' <summary>
     ''' The ticked items, in list order.
     ''' </summary>
-    Public ReadOnly Property CheckedItems As List(Of Object)
+    Public ReadOnly Property CheckedItems As CheckedListBox.CheckedItemCollection
         Get
-            Dim ret As New List(Of Object)
-            For i As Integer = 0 To Items.Count - 1
-                If GetItemChecked(i) Then ret.Add(Items(i))
-            Next
-            Return ret
+            Return _list.CheckedItems
         End Get
     End Property
 
@@ -101,28 +92,20 @@ Public Class uctComboboxChecklist
 
     Private Sub ShowList()
         Me.DroppedDown = False
-        _filling = True
-        _list.Items.Clear()
         _list.CheckOnClick = CheckOnClick
         _list.Font = Me.Font
-        For i As Integer = 0 To Items.Count - 1
-            _list.Items.Add(Items(i), GetItemChecked(i))
-        Next
-        _filling = False
         Dim rows As Integer = Math.Max(1, Math.Min(Items.Count, Math.Max(1, MaxDropDownItems)))
         Dim host As ToolStripControlHost = DirectCast(_popup.Items(0), ToolStripControlHost)
         host.Size = New Size(Math.Max(Me.Width, DropDownWidth), rows * _list.ItemHeight + 4)
         _popup.Show(Me, New Point(0, Me.Height))
     End Sub
 
+    ''' <summary>
+    ''' Hands the list's ItemCheck on; the box's text follows once the tick has changed.
+    ''' </summary>
     Private Sub List_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs)
-        If _filling Then Return
-        _fromList = True
-        Try
-            SetItemChecked(e.Index, e.NewValue <> CheckState.Unchecked)
-        Finally
-            _fromList = False
-        End Try
+        RaiseEvent ItemCheck(Me, e)
+        If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf ShowCheckedText))
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
