@@ -70,15 +70,22 @@ Partial Module RosterHelpers
         Return WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.ThisIsMainSiteForStaffMember(item, siteCode, settings)
     End Function
 
-    ''' <summary>The empty split a manual column's minutes are kept on, for the given day and department.</summary>
+    ''' <summary>
+    ''' A new empty split for the day and department, as CreateSplit makes it where the same code
+    ''' adds the first split of a shift with no splits (RosterHelpers.8.vb).
+    ''' </summary>
     Friend Function FormatDateWithPattern(ByVal onDate As Date, ByVal department As String) As Object
-        Return New ObsaTo.Core.Timesheet.Split With {.StartTime = onDate, .EndTime = onDate, .Department = department}
+        Return CreateSplit(onDate, department)
     End Function
 
     Friend Function HasNoPubHols(ByVal payGroup As clGroups.clPayGroup) As Boolean
         Return payGroup.NoPubHols()
     End Function
 
+    ''' <summary>
+    ''' No code of the first commit says what this check does; like _comodMain.InvokeStartupRoutine
+    ''' it stands for a left-out statement and runs the empty StartupTasks.RunStartupTask.
+    ''' </summary>
     Friend Sub RunBackgroundCheck()
         Global.StartupHelpers.StartupTasks.RunStartupTask()
     End Sub

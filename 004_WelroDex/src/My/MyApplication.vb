@@ -28,7 +28,7 @@ Partial Friend Class MyApplication
         If ControlHelpers.CaptureInProgress Then
             Me.MainForm = My.Forms.frmNewLookMain
         Else
-            Me.MainForm = My.Forms.RosterForm
+            Me.MainForm = My.Forms.frmMain
         End If
     End Sub
 

@@ -24,7 +24,7 @@ Partial Friend Class RosterEditor
         End If
 
         Select Case rt
-            Case modEnums.enumRosterType.TEMPLATE, modEnums.enumRosterType.ROTATING_ROSTER
+            Case modEnums.enumRosterType.TEMPLATE, modEnums.enumRosterType.NORMAL_ROSTER
                 ' Weekday with vbMonday gives Monday = 1, so subtracting 1 matches a 0-based index
                 ' where 0 is Monday. For example, a Wednesday (2) with index 0 advances 5 days to
                 ' the next Monday. The loop only moves forward, never back.

@@ -252,6 +252,8 @@ Partial Friend Class RosterEditor
         Return DirectCast(access, WelroDex.clAccess).DeleteRosters
     End Function
 
+    ' The test the same filter code makes by name at RosterEditor.11 (lines 155 and 212): the user
+    ' can reach at least one of the site's departments.
     Friend Shared Function CheckRemoteStatus() As Boolean
         Return Global.App.RosterHelpers.HasAccessibleDepartment()
     End Function
@@ -264,8 +266,9 @@ Partial Friend Class RosterEditor
         Return Global.WelroDex._comodMain.IsPubHol(checkDate, DirectCast(pubHols, WelroDex.clPubHols), DirectCast(locHols, WelroDex.clPubHols), includeLocal)
     End Function
 
+    ''' <summary>The site's republish-optional setting, as the roster settings form shows it.</summary>
     Friend Shared Function IsRepublishOptional(ByVal siteCode As String) As Boolean
-        Return Global.WelroDex._comodFiles.GlobalSettings.Roster.RepublishOptional
+        Return Global.WelroDex.modRosterPublishing.RosterRepublishOptional(siteCode)
     End Function
 
     Friend Shared Function StaffInDepartment(ByVal staffCode As String, ByVal department As String) As Boolean

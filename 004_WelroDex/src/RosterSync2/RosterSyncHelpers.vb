@@ -114,7 +114,10 @@ Module RosterSyncHelpers
         Dim apiKey As String = StringTables.GetMessageText(651386)
         Dim settings As Core.GarviDexSettings = Nothing
         Dim api As New Core(apiUser, apiKey, 1, False, "")
-        api.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+        If _comodMain.gbTestingMode Then
+            api.RouteToTestingServer()
+        End If
+        api.SetRoutingServer(False, _comodMain.gsApiServer)
         Dim errMsg As String = ""
         Dim departments As New Core.Departments
         If Not api.GetGarviDexSettingsAndDepartments(siteCode, settings, departments, errMsg) Then

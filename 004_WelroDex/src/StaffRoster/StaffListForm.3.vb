@@ -141,8 +141,8 @@ Partial Friend Class StaffListForm
 
         End If
 
-        PayLevelIndex = clPayLevels.indexOfPayLevel _
-            (_comodFiles.PayLevels, _comodMain.GetPayLevel(thisStaff.PayLevelAdjust, thisStaff.PayLevelAdjustDate, thisStaff.PayLevel), thisStaff.PayGroup, PayGroupBatch)
+        PayLevelIndex = _comodFiles.PayLevels.IndexOf _
+            (_comodMain.GetPayLevel(thisStaff.PayLevelAdjust, thisStaff.PayLevelAdjustDate, thisStaff.PayLevel), thisStaff.PayGroup, PayGroupBatch)
 
         If PayLevelIndex <> -1 Then
 

@@ -38,7 +38,7 @@ Partial Friend Class StaffListForm
         End If
 
         ' A False result ends the click without opening any dialog.
-        If AccrualReports.AccrualComparers.QueryRosterBuilderFields(Me, _comodFiles.AppCredentials.LocationName, Today, False, rptPrintData, sSortBy, chkShowTerm.Checked, sSiteName) = False Then Exit Sub
+        If AccrualReports.AccrualComparers.PrintDocketReports(Me, _comodFiles.AppCredentials.LocationName, Today, False, rptPrintData, sSortBy, chkShowTerm.Checked, sSiteName) = False Then Exit Sub
 
         If rptPrintData.Sections.Count > 0 Then
             Dim sDateRange As String
@@ -82,7 +82,7 @@ Partial Friend Class StaffListForm
         End If
 
         ' Same query as the site report, but with the fourth argument True.
-        If AccrualReports.AccrualComparers.QueryRosterBuilderFields(Me, _comodFiles.AppCredentials.LocationName, Today, True, rptPrintData, sSortBy, Me.chkShowTerm.Checked, sSiteToPrint) = False Then Exit Sub
+        If AccrualReports.AccrualComparers.PrintDocketReports(Me, _comodFiles.AppCredentials.LocationName, Today, True, rptPrintData, sSortBy, Me.chkShowTerm.Checked, sSiteToPrint) = False Then Exit Sub
 
         If rptPrintData.Sections.Count <= 0 Then
             Exit Sub

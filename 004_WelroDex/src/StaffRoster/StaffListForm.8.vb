@@ -62,7 +62,7 @@ Partial Friend Class StaffListForm
         For intStaff = 0 To intLastStaffIndex
             ' Terminated staff are kept only when the show-terminated box is ticked.
             If Not chkShowTerm.Checked Then
-                If AllStaff.Items(intStaff).isDeleted Then 'Work out if the employee has been terminated
+                If WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.IsTerminated(AllStaff.Items(intStaff)) Then 'Work out if the employee has been terminated
                     GoTo SkipUser
                 End If
             End If

@@ -181,10 +181,10 @@ Module PayrollTimesheetImporter
         ' The audit is sent before and after the report preview, so both the display and its end
         ' are recorded.
         If ReallocationTable.Rows.Count > 0 Then
-            modSportal.Send_WageLochAudit(Cloud.Session.modSession.Username, _comodFiles.Access.UserName.ToString(), "", StringTable.StringTable.GetMessageText(271926), StringTable.StringTable.GetMessageText(271980), False)
+            modSportal.Send_BridaToAudit(Cloud.Session.modSession.Username, _comodFiles.Access.UserName.ToString(), "", StringTable.StringTable.GetMessageText(271926), StringTable.StringTable.GetMessageText(271980), False)
             MessageDialogs.MessageBoxCompat.ShowMessage(form, StringTable.StringTable.GetMessageText(272034), MsgBoxStyle.Critical, Nothing)
             ShowPrintPreview(ReallocationTable)
-            modSportal.Send_WageLochAudit(Cloud.Session.modSession.Username, _comodFiles.Access.UserName.ToString(), "", StringTable.StringTable.GetMessageText(272122), StringTable.StringTable.GetMessageText(272178), False)
+            modSportal.Send_BridaToAudit(Cloud.Session.modSession.Username, _comodFiles.Access.UserName.ToString(), "", StringTable.StringTable.GetMessageText(272122), StringTable.StringTable.GetMessageText(272178), False)
         End If
 
         ' Rows on the main sheet for staff whose first site is another site are removed. Staff

@@ -240,6 +240,16 @@ Partial Public Class RosterStripAPIv1_0
         End Function
     End Class
 
+    ' The strip's code names these fields otherwise. Init and the constructors write only RosterDate,
+    ' Span, BlockMinutes, MinimumSplitMins, MinimumMinutesBetweenSplits, DefaultLen, IsInitialised,
+    ' ShowUntilCloseAndRequired and ShowAction, matching the fields below by type and order; any other
+    ' name is only read, in the place of one of them: ShiftDate = RosterDate (DAY_ZERO, BaseDate, TimeBase,
+    ' Init, ... : the InitDateTime GetSpan takes), Period = Span (DisplayStart), StartX = BlockMinutes
+    ' (StepMinutes, IntervalMinutes, IntervalTime, DisplayEnd: clBlocks' Interval), EndX =
+    ' MinimumSplitMins (MinSplitMinutes, TimeFormat: frmInsertInto's MinSplitLength), RowIndex =
+    ' MinimumMinutesBetweenSplits (SplitGapMinutes, MinSplitGap, StepTolerance), TeamIndex = DefaultLen,
+    ' IsValid = IsInitialised (IsReady), IsDirty = ShowUntilCloseAndRequired, IsLocked = ShowAction
+    ' (CanEnterShift: the action item shown in place of Clear).
     Private Class RosterContext
         Public IsValid As Boolean
         Public ShiftDate As DateTime
@@ -248,6 +258,10 @@ Partial Public Class RosterStripAPIv1_0
         Public IsDirty, IsLocked As Boolean
     End Class
 
+    ' One drag at a time, under several names: StartIndex = SplitIndex, StartSplit (iSelectedSplit,
+    ' MovingSplit, iSpanIdx), TargetIndex = AdjacentSplit (iSpanSplitMbrIdx), Offset = StartX, Origin
+    ' (iMouseDownX), Time = BoundaryTime, OriginalTime (tMouseDown), Mode (iDir, ResizeEdge),
+    ' PreviousMode = AdjacentMode (iLinkDir), Kind = Status. The names in brackets are never written.
     Partial Private Class RosterAction
         Public Kind As RosterStripAPIv1_0.RosterAction.ActionKind
         Public Offset As Integer

@@ -531,7 +531,10 @@ Partial Public Module _comodMain
 
         ' Testing mode must be applied after login, since it reroutes the API object the login may
         ' have set up.
-        BridaToAPIv2_0.SetRoutingServer(gbTestingMode, gsApiServer)
+        If gbTestingMode Then
+            BridaToAPIv2_0.RouteToTestingServer()
+        End If
+        BridaToAPIv2_0.SetRoutingServer(False, gsApiServer)
 
         ' Whatever the login screens assigned to _comodFiles.Access is replaced by the value taken
         ' before they opened.

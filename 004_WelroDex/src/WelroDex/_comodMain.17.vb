@@ -278,7 +278,10 @@ Partial Public Module _comodMain
                                                    Email2,
                                                    "")
 
-        BridaToAPIv2_0.SetRoutingServer(gbTestingMode, gsApiServer)
+        If gbTestingMode Then
+            SwitchToTestServer(BridaToAPIv2_0)
+        End If
+        BridaToAPIv2_0.SetRoutingServer(False, gsApiServer)
 
         _comodFiles.AppCredentials.Username = LoginUsername
         _comodFiles.AppCredentials.APIKey = LoginAPIKey

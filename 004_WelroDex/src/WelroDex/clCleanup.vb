@@ -69,7 +69,8 @@ Namespace WelroDex
                 ' key-based session, which is routed to the testing server in testing mode.
                 saveGlobCoreApi = _comodMain.BridaToAPIv2_0
                 mBridaToAPI = New Core(False, apiKey, apiSecret, 0, True, "")
-                mBridaToAPI.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+                If _comodMain.gbTestingMode Then mBridaToAPI.RouteToTestingServer()
+                mBridaToAPI.SetRoutingServer(False, _comodMain.gsApiServer)
                 GarviDex = RosterSync2.RosterSyncHelpers.LoadSoftSettings(SiteCode)
                 ' Public holidays, local holidays and the pay group are loaded once per instance
                 ' and passed to every roster and template read. Errors from these reads only end
@@ -269,7 +270,10 @@ Namespace WelroDex
                 SaveCore = _comodMain.BridaToAPIv2_0
                 ' The site list comes from a login session rather than an API key.
                 SoapSession = New Core(_LoginID, _Password, 1, False, "")
-                SoapSession.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+                If _comodMain.gbTestingMode Then
+                    SoapSession.RouteToTestingServer()
+                End If
+                SoapSession.SetRoutingServer(False, _comodMain.gsApiServer)
                 ' The login session sits in the shared session slot only around the List call,
                 ' whose session argument is Nothing. The saved session is put back on both the
                 ' success and failure paths.
@@ -559,7 +563,10 @@ Namespace WelroDex
                         ' application credentials. It honours the session's disable-changes
                         ' setting and is routed to the testing server in testing mode.
                         CopyCore = New Core(False, _comodFiles.AppCredentials.APIKey, _comodFiles.AppCredentials.APISecret, 0, Cloud.Session.modSession.DisableChangesToDataOnServer, "")
-                        CopyCore.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+                        If _comodMain.gbTestingMode Then
+                            CopyCore.RouteToTestingServer()
+                        End If
+                        CopyCore.SetRoutingServer(False, _comodMain.gsApiServer)
                         SaveCore = _comodMain.BridaToAPIv2_0
                         ' The shared session slot points at the paysheet session during this loop
                         ' and is put back afterwards.

@@ -30,6 +30,7 @@ Namespace WelroDex
         Me.ParallelListOF_CustomAccrualImportLayout = New List(Of clsGenericAccrImport.clsFileMapping)
 
         Me.Audit = New clAudit
+        Me.System = New clSystem
     End Sub
 
     <Serializable()> Public Class clRoster
@@ -497,6 +498,19 @@ Namespace WelroDex
 
     '20170814'
     Public Audit As clAudit
+
+    ''' <summary>
+    ''' General number settings; RoundingString formats the amounts in the budget grids.
+    ''' </summary>
+    Public [System] As clSystem
+
+    <Serializable()> Public Class clSystem
+        Sub New()
+            Me.RoundingString = "0.00"
+        End Sub
+
+        Public RoundingString As String
+    End Class
 
 #Region " Methods "
 

@@ -26,6 +26,13 @@ Public Class clGroups
         Return Current
     End Function
 
+    ''' <summary>
+    ''' The pay-group sets by position: 0 is the current set, 1 the future one.
+    ''' </summary>
+    Public Function At(ByVal Index As Integer) As clPayGroup
+        Return If(Index = 0, Current, Future)
+    End Function
+
     Public Function GetPayGroupAt(ByVal PeriodStartDate As Date) As clPayGroup
         Return At(PeriodStartDate)
     End Function

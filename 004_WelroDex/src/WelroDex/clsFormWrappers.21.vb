@@ -90,7 +90,11 @@ Partial Public Class clsFormWrappers
             Return CompilerShims.RosterHelpers.GetListItemText(index)
         End Function
 
-        ''' <summary>True for a site code with text (the sites list never holds a blank one).</summary>
+        ''' <summary>
+        ''' True for a site code with text (the sites list never holds a blank one). The name reads
+        ''' the other way round, but both callers go on to load that site's files, which a blank
+        ''' code has none of; clsFormWrappers.12's ValidateString makes the same test there.
+        ''' </summary>
         Friend Shared Function IsBlankText(ByVal text As String) As Boolean
             Return Not String.IsNullOrEmpty(text)
         End Function

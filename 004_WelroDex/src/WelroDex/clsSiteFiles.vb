@@ -293,7 +293,10 @@ Partial Public Class clsSiteFiles
     Private Function CreateCoreApi(apiKey As String, apiSecret As String) As ObsaTo.Core
         Dim api As New ObsaTo.Core(False, apiKey, apiSecret, 0, True, "")
         ' In testing mode every API object built here is routed to the testing server.
-        api.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+        If _comodMain.gbTestingMode Then
+            RouteToTestingServer4(api)
+        End If
+        api.SetRoutingServer(False, _comodMain.gsApiServer)
         Return api
     End Function
 
@@ -407,6 +410,10 @@ Partial Public Class clsSiteFiles
         End If
         Return UserSettingsData
     End Function
+
+    Friend Shared Sub RouteToTestingServer4(ByVal api As Object)
+        DirectCast(api, ObsaTo.Core).RouteToTestingServer()
+    End Sub
 
     Friend Shared Function LookupFunctionValue(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)

@@ -583,6 +583,12 @@ HookEvents:
         Return DirectCast(target, frmEndOfDay_API).lblInstruct
     End Function
 
+    ' Whether the notes box is read-only (joined notes, or a confirmed day): such notes are not
+    ' stored back.
+    Friend Shared Function GetTextBoxFlag(ByVal target As Object) As Boolean
+        Return DirectCast(target, TextBoxBase).ReadOnly
+    End Function
+
     ' The back colour the instruction label takes when the day holds a public-holiday part.
     Friend Shared Function GetAlertColor() As Color
         Return Color.DarkRed

@@ -112,7 +112,7 @@ Partial Public Class frmEndOfDay_API
         End While
 
         ' Notes are stored only under sDept, which is the first filtered department.
-        If Not txtNotes.ReadOnly Then
+        If Not GetTextBoxFlag(txtNotes) Then
             mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo(sDept).Notes = txtNotes.Text
         End If
 

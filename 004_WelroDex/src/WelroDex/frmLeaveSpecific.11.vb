@@ -280,7 +280,7 @@ Partial Public Class frmLeaveSpecific
     ''' </summary>
     Private Sub ApplyRowTheme(ByVal i As Integer, ByVal TakeFromDayOffHighlightOfSplitCalandar As Boolean)
 
-        Dim staffRst As clsSkin2.clTheme = Helpers2.SkinModule.CreateTheme()
+        Dim staffRst As clsSkin2.clTheme = CType(FetchDefaultValue(), clsSkin2.clTheme)
         Dim c As Nullable(Of System.Drawing.Color)
         If TakeFromDayOffHighlightOfSplitCalandar = True Then
             c = GetDayOffForeColor()

@@ -124,7 +124,7 @@ Partial Public Class frmLeaveSpecific
             dtCheckIfLeaveDate = EndDate.AddDays(1)
         End If
 
-        Helpers2.SkinModule.CreateTheme()
+        FetchDefaultValue()
 
         If dtCheckIfLeaveDate > EndDate Then
             _rosterStrips(intStripNumber).Visible = False

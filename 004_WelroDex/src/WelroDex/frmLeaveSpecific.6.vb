@@ -92,7 +92,7 @@ Namespace WelroDex
                                                 If Not RequestsToModify(MatchedReqId).ContainsKey(CurrentLeaveStartDate.getDateOfLeave) Then
                                                     RequestsToModify(MatchedReqId).Add(CurrentLeaveStartDate.getDateOfLeave, CompareLeaveDate)
                                                 End If
-                                            ElseIf Not CompareLeaveDate.DeleteThisDate AndAlso CompareLeaveDate.ToString() <> CurrentLeaveStartDate.ToString() Then
+                                            ElseIf Not CompareLeaveDate.DeleteThisDate AndAlso DescribeLeaveDate(CompareLeaveDate) <> DescribeLeaveDate(CurrentLeaveStartDate) Then
                                                 If Not NewLeaveList.ContainsKey(MatchedReqId) Then
                                                     NewLeaveList.Add(MatchedReqId, New SortedList(Of Date, clsLeaveDates.clsLeaveDate))
                                                 End If

@@ -164,5 +164,15 @@ Partial Public Class frmLeaveSpecific
     Friend Shared Sub AttachClickHandler2(ByVal item As Object, ByVal handler As EventHandler)
         AddHandler DirectCast(item, ToolStripItem).Click, handler
     End Sub
+
+    ' The colours of the theme in force.
+    Friend Shared Function FetchDefaultValue() As Object
+        Return Helpers2.SkinModule.CreateTheme()
+    End Function
+
+    ' How a leave date reads (staff, date, leave times, total), to tell whether it changed.
+    Friend Shared Function DescribeLeaveDate(ByVal leaveDate As Object) As String
+        Return DirectCast(leaveDate, clsLeaveDates.clsLeaveDate).ToString()
+    End Function
 End Class
 End Namespace

@@ -244,7 +244,10 @@ Public Class frmNewLookBackup_API
             With tmpAuth.Items(iLoc)
                 ' Each location gets its own API core built from that location's key and secret.
                 Dim oAPI As New ObsaTo.Core(False, .APIKey, .APISecret, 0, False, "")
-                oAPI.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+                If _comodMain.gbTestingMode Then
+                    oAPI.RouteToTestingServer()
+                End If
+                oAPI.SetRoutingServer(False, _comodMain.gsApiServer)
 
                 Dim tmpSettings As ObsaTo.Core.GarviDexSettings = Nothing
                 If Not oAPI.GetGarviDexSettings(.Name, tmpSettings, strError) Then

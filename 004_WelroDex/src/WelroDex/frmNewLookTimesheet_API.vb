@@ -294,6 +294,8 @@ Partial Public Class frmNewLookTimesheet_API
         Return DirectCast(source, DataSources.NewLookEndOfDayForm).GetDayIndexBase()
     End Function
 
+    ' Whether the day is confirmed: the undo line of SetUndoRedoState tests Not CanEditDay where
+    ' its twin redo line tests Not IsDayConfirmed for the same day.
     Friend Shared Function CanEditDay(ByVal source As Object, ByVal dayIndex As Integer) As Boolean
         Return DirectCast(source, DataSources.NewLookEndOfDayForm).IsDayConfirmed(dayIndex)
     End Function

@@ -81,7 +81,7 @@ Partial Public Class frmOnboardingStaffManagement
 
         'Load Pay Groups
 
-        pg = _comodFiles.Groups.Current 'Consider the first pay group as the staff should be added in the first payrun start with only if we have one pay group move on
+        pg = _comodFiles.Groups.At(0) 'Consider the first pay group as the staff should be added in the first payrun start with only if we have one pay group move on
         cboPayGroup.Items.Clear()
         cboPayGroup.Items.Add(ResString.AddNewDepartment)
         For gs = 0 To pg.Groups.Count - 1

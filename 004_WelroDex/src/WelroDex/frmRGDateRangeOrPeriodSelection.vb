@@ -192,6 +192,14 @@ Public Class frmRGDateRangeOrPeriodSelection
         AddHandler cmbYear.SelectedIndexChanged, AddressOf cmbYear_SelectedIndexChanged
     End Sub
 
+    ''' <summary>
+    ''' Loads the period list for the one site chosen (the list is shown and filled), or, with no
+    ''' single site, collapses it and clears its checked periods.
+    ''' </summary>
+    Public Sub LoadPeriods(ByVal ForOneSite As Boolean)
+        ShowPeriodSel = ForOneSite
+    End Sub
+
     Public Sub LoadPeriods()
         Dim oldcursor As Cursor
         Dim Periods As List(Of String)

@@ -126,7 +126,7 @@ Partial Public Class frmRGExceptions
             Me.DateRangeOrPeriodSelection.SiteList = Me.SiteListSelection.SelectedSitesGarviDexList
         End If
 
-        DateRangeOrPeriodSelection.ShowPeriodSel = (Me.SiteListSelection.SelectedSitesListCount = 1)
+        DateRangeOrPeriodSelection.LoadPeriods(Me.SiteListSelection.SelectedSitesListCount = 1)
 
     End Sub
 

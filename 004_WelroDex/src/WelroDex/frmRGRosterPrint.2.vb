@@ -76,7 +76,7 @@ Partial Public Class frmRGRosterPrint
 
         Select Case TabIndex
             Case 0
-                If _siteListSelection.SelectedSitesListCount(False) = 0 Then
+                If _siteListSelection.GridSiteManager.RowsInList = 0 Then
                     C.Add("Please select at least one site")
                     ValidInfo = False
                 End If
@@ -108,7 +108,7 @@ Partial Public Class frmRGRosterPrint
 
     Public Sub SiteGridChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         ' With more than one site the period picker is hidden and only the date range can be used.
-        If _siteListSelection.SelectedSitesListCount(False) > 1 Then
+        If _siteListSelection.GridSiteManager.RowsInList > 1 Then
             _dateRangeSelection.ShowPeriodSel = False
             _dateRangeSelection.ShowDateSel = True
         Else

@@ -171,5 +171,19 @@ Partial Public Class frmRGSiteListSelection
     Friend Sub SetFilterTimer(ByVal value As Timer)
         tmrFilter = value
     End Sub
+
+    ''' <summary>The site grid seen as a list (this form holds it).</summary>
+    Public ReadOnly Property GridSiteManager As frmRGSiteListSelection
+        Get
+            Return Me
+        End Get
+    End Property
+
+    ''' <summary>The site rows the grid lists, the header row left out.</summary>
+    Public ReadOnly Property RowsInList As Integer
+        Get
+            Return grdSiteList.Rows.Count - grdSiteList.Rows.Fixed
+        End Get
+    End Property
 End Class
 End Namespace

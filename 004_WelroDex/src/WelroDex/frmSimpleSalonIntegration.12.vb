@@ -55,7 +55,7 @@ Partial Public Class frmSimpleSalonIntegration
         siteInfo.Enabled = True
 
         'Save to database
-        If siteInfo.doWrite() Then
+        If AddSimpleSalonSiteToDB(siteInfo, modSession.Username) Then
             Success = True
         End If
 

@@ -121,5 +121,13 @@ Partial Public Class frmSimpleSalonIntegration
     Friend Shared Function GetIndexedValue(ByVal id As Integer) As Object
         Return Global.StringTable.StringTable.GetMessageText(id)
     End Function
+
+    ''' <summary>
+    ''' Adds the site to the portal's site list as every other site record is saved (doWrite). The
+    ''' record holds no field for the user who adds it, so the user name is not stored.
+    ''' </summary>
+    Friend Shared Function AddSimpleSalonSiteToDB(ByVal siteInfo As Object, ByVal username As String) As Boolean
+        Return DirectCast(siteInfo, SimpleSalonAPI.SimpleSalonSiteInfo).doWrite()
+    End Function
 End Class
 End Namespace

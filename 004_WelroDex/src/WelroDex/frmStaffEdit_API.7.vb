@@ -136,7 +136,7 @@ Partial Public Class frmStaffEdit_API
                 mbEntReq = True
                 CType(GetEntitlementsListView(Me), ListView).Items.Clear()
                 For iGroup = 0 To glEntitlements.Count - 1
-                    lvi = CType(GetEntitlementsListView(Me), ListView).Items.Add(glEntitlements(iGroup).ToString())
+                    lvi = CType(GetEntitlementsListView(Me), ListView).Items.Add(CStr(GetEntitleDisplayName(glEntitlements(iGroup))))
                     lvi.Tag = glEntitlements(iGroup).Name
                     If mbForEdit Then
                         ' When editing, every entitlement is ticked unless the staff member's

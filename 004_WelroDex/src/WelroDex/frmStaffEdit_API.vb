@@ -1212,6 +1212,11 @@ Partial Public Class frmStaffEdit_API
         Return value.ToShortDateString()
     End Function
 
+    ' An entitlement as listed: its alias, or its name where it has none.
+    Friend Shared Function GetEntitleDisplayName(ByVal entitle As Object) As Object
+        Return DirectCast(entitle, clGroups.clEntitle).ToString()
+    End Function
+
     ' The back colour of the focused row in the qualifications grid (its text is white).
     Friend Shared Function GetSelectionHighlightColor() As Color
         Return SystemColors.Highlight

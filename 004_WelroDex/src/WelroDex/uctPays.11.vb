@@ -61,7 +61,7 @@ Partial Friend Class uctPays
 
         If Not AppSettings.ControlHelpers.CaptureInProgress Then
             If Helpers2.SkinModule.IsSkinReady Then
-                With CType(Helpers2.SkinModule.CreateTheme(), clsSkin2.clTheme)
+                With CType(WelroDex.modMain.rThisSkin, clsSkin2.clTheme)
                     Me._lblDailyHoursHeading.BackColor = .FormBody.BackColor()
                     Me._lblDailyHoursHeading.ForeColor = .FormBody.ForeColor()
                 End With

@@ -27,8 +27,11 @@ Namespace WelroDex.ExternalInterfaces
             ObjLoch = New ObsaTo.Core(m_APIKey, m_APISecret, 1, False, "")
 
             ' Routing is switched before any request is made, so the settings call goes to the
-            ' testing server or the configured one.
-            ObjLoch.SetRoutingServer(gbTestingMode, gsApiServer)
+            ' testing server.
+            If gbTestingMode Then
+                ObjLoch.RouteToTestingServer()
+            End If
+            ObjLoch.SetRoutingServer(False, gsApiServer)
 
             m_ErrDetails = ""
 

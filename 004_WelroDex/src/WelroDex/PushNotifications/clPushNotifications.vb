@@ -18,7 +18,7 @@ Namespace WelroDex.PushNotifications
         Public WhenSent As String
         Public WhenSent_UTC As String
         Public ExpiresOn As String
-        Public Action As ObsaTo.UpdateActions
+        Public Action As UpdateActions
 
         Public SendTo As List(Of clSendToGroups)
         Public Sub SaveNewMsgToLocalSQL(ByVal SiteCode As String, _
@@ -151,6 +151,8 @@ Namespace WelroDex.PushNotifications
                 newSendTo.SiteCodeNoteId = mySendTo.SiteCodeNoteId
             Next
         End Sub
+        ' left out of the build: nothing calls it, and it writes the ids that the record classes keep read-only
+#If False Then
         ''' <summary>
         ''' Groups are appended to SendToObject without clearing it, and each new record is tied to
         ''' SqlC's connection. Action is not written.
@@ -184,6 +186,7 @@ Namespace WelroDex.PushNotifications
                 newSendTo.SiteCodeNoteId = mySendTo.SiteCodeNoteId
             Next
         End Sub
+#End If
         ''' <summary>
         ''' Returns True only for a 200 OK reply. Any exception returns False, including the
         ''' WebException that GetResponse raises for error statuses.

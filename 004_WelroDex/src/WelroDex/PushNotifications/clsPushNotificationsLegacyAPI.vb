@@ -2,6 +2,8 @@ Imports System.Net
 Imports System.IO
 
 Namespace WelroDex.PushNotifications
+' left out of the build: nothing uses it (pushes go through clsPushNotificationsFirebaseV1), and its reply type MessageResult and GZipDecompressString stand nowhere
+#If False Then
 ''' <summary>
 ''' Posts a JSON message for a list of device tokens to the cloud messaging send endpoint, and can
 ''' also write to the Windows event log.
@@ -165,4 +167,5 @@ Public Class clsPushNotificationsLegacyAPI
     End Function
 
 End Class
+#End If
 End Namespace

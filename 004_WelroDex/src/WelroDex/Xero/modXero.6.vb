@@ -60,9 +60,9 @@ Partial Public Module modXero
                     If StringContains(pageText, LookupString(293606)) Then
                         _callbackUrl = CStr(LookupString(293670))
                     ElseIf StringContains(pageText, StringTable.StringTable.GetMessageText(294170)) Then
-                        ' _isUpdatePending is raised only after ProcessPage has returned without
+                        ' _isUpdatePending is raised only after CheckXML has returned without
                         ' throwing.
-                        ProcessPage(browser)
+                        CheckXML(browser)
                         _isUpdatePending = True
                     End If
 
@@ -73,7 +73,7 @@ Partial Public Module modXero
                         ' so this page type can repeat without moving on to stage 4.
                         _retryCount = _retryCount - 1
                     ElseIf StringContains(bodyText, LookupString(294170)) Then
-                        ProcessPage(browser)
+                        CheckXML(browser)
                         _retryCount = _retryCount - 1
                         _isUpdatePending = True
                     ElseIf StringContains(bodyText, LookupString(294232)) Then

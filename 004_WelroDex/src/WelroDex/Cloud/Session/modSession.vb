@@ -22,8 +22,9 @@ Namespace WelroDex.Cloud.Session
             Submitted = OK
             ' App.RosterHelpers.LoadRosterDatesIntoList passes this name for the same call.
             [Default] = OK
-            ' RosterPrinting3.PrintReports passes this name for the same call.
-            ROSTER = OK
+            ' RosterPrinting3.PrintReports passes this name; no twin of its call passes 0, so it
+            ' has its own flag (GetRosterFileDates reads none of them; only ALL is ever tested).
+            ROSTER = 1
         End Enum
 
         Public Username As String

@@ -423,7 +423,10 @@ Public Class clLorvoNoConfig
         Dim Password As String = "9113482f2fa544cd5920e926d5605d2a"
 
         Dim BridaToCloudAPI As New ObsaTo.Core(UserName, Password, 0, False, "")
-        BridaToCloudAPI.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+        If _comodMain.gbTestingMode Then
+            BridaToCloudAPI.RouteToTestingServer()
+        End If
+        BridaToCloudAPI.SetRoutingServer(False, _comodMain.gsApiServer)
 
         If Not SiteList.Contains(_comodFiles.AppCredentials.Username) Then
             SiteList.Add(_comodFiles.AppCredentials.Username)
@@ -508,7 +511,10 @@ Public Class clLorvoNoConfig
             ' client.
             If l_site.APIKey <> "" Then
                 api = New ObsaTo.Core(l_site.APIKey, l_site.APISecret, 0, WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer, "")
-                api.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+                If _comodMain.gbTestingMode Then
+                    api.RouteToTestingServer()
+                End If
+                api.SetRoutingServer(False, _comodMain.gsApiServer)
             End If
 
             If IsBureauMasterRecord Then
@@ -635,7 +641,10 @@ Public Class clLorvoNoConfig
 
             If l_Site.APIKey <> "" Then
                 API = New ObsaTo.Core(l_Site.APIKey, l_Site.APISecret, 0, WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer, "")
-                API.SetRoutingServer(_comodMain.gbTestingMode, _comodMain.gsApiServer)
+                If _comodMain.gbTestingMode Then
+                    API.RouteToTestingServer()
+                End If
+                API.SetRoutingServer(False, _comodMain.gsApiServer)
             End If
 
             ' SortedList.Item throws KeyNotFoundException for a missing key, so every enabled,
