@@ -2,6 +2,13 @@ Namespace WelroDex
 Partial Public Class clReportInfo
 
 	''' <summary>
+	''' A report with no steps yet (AddWizardStep adds them).
+	''' </summary>
+	Public Sub New()
+		Me.WizardSteps = New List(Of clWizardStep)
+	End Sub
+
+	''' <summary>
 	''' A report with its steps still to add (AddWizardStep). RunRoutine is handed this report info
 	''' when the wizard's Finish starts it on its own thread.
 	''' </summary>

@@ -77,7 +77,7 @@ Public Class clReportInfo
 
 
 	''' <summary>
-	''' WizardSteps is created by the constructor that takes the report's id.
+	''' WizardSteps is created by the constructors.
 	''' </summary>
 	Public Function AddWizardStep(ThisStep As clWizardStep) As Integer
 		WizardSteps.Add(ThisStep)

@@ -151,7 +151,7 @@ Namespace WelroDex
                 End If
 
                 If Not IsCustom Then
-                    ResetGridColumns(GridActions)
+                    ResetColumns(GridActions)
                 End If
 
                 ' The department column is both the group key and a page break, so each department

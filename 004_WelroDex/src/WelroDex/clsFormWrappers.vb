@@ -16,6 +16,8 @@ Partial Public Class clsFormWrappers
 
         Private _utils As Utils
 
+        ' left out of the build: nothing calls or joins it, and the old translation library it reads (ModRoster, moTranslate, TransTypes) stands nowhere
+#If False Then
         Public Sub FormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
             ' The suffix gives this report an ID distinct from the department-and-role report it
             ' extends.
@@ -28,6 +30,7 @@ Partial Public Class clsFormWrappers
 
             AddHandler ReportReady, AddressOf StripNoTimes
         End Sub
+#End If
 
         Friend Shared Function RestrictsDepartments(ByVal siteFiles As Object) As Boolean
             Return Global.WelroDex.frmRGMultiSiteTimeSheet.RestrictsDepartments(siteFiles)

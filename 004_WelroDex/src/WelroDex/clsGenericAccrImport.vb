@@ -54,6 +54,8 @@ Partial Public Class clsGenericAccrImport
 #End If
 
     Public ProfileName As String
+    ' left out of the build: nothing calls ImportData or uses clsImportLayout, and the server-side import types and call they need (Core.ImportOptions, CommonData, SiteData, Accruals.ImportAccrualsFile) stand nowhere
+#If False Then
     Public Class clsImportLayout
         Public ImportOptions As New Core.ImportOptions
         Public FirstRowOfColHeadings As Integer = 0
@@ -76,6 +78,7 @@ Partial Public Class clsGenericAccrImport
     Public Shared Sub ImportData(ByVal Layout As clsImportLayout, ByVal FileName As String, ByVal ForSite As Core.SiteData, ByVal CommonData As Core.CommonData, Optional ByVal sTABSLongNameOFCallingSite As String = "")
         BridaToAPIv2_0.Core.Accruals.ImportAccrualsFile(Layout, FileName, ForSite, CommonData, sTABSLongNameOFCallingSite)
     End Sub
+#End If
 
     Friend Shared Sub DeleteFile(ByVal path As Object)
         Global.CompilerShims.RosterHelpers.DeleteFile(path)

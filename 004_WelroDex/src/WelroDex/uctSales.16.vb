@@ -5,6 +5,8 @@ Partial Public Class uctSales
     Inherits System.Windows.Forms.UserControl
 
 
+    ' left out of the build: nothing calls it, and the old program's staff list (LochEmployees), staff menu (manStaffMenu) and comodMain stand nowhere
+#If False Then
     ''' <summary>
     ''' Adds to the caller's arrays without clearing them. DayTotal must have 14 rows on fortnightly
     ''' rosters, otherwise 7, and one column per cost centre or department.
@@ -64,6 +66,7 @@ Partial Public Class uctSales
             End If
         End If
     End Sub
+#End If
 
 End Class
 End Namespace

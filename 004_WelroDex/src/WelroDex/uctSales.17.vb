@@ -9,6 +9,8 @@ Namespace WelroDex
 Partial Public Class uctSales
     Inherits System.Windows.Forms.UserControl
 
+    ' left out of the build: nothing calls it (edits go through grd_AfterEdit), and the old program's WorkingArea.SALES_NAME stands nowhere
+#If False Then
     ''' <summary>
     ''' Saves an edited projected, actual or lotto sales cell for its department and day, then
     ''' refreshes the affected row totals, wage percentages, sales per labour hour and variance.
@@ -294,6 +296,7 @@ Partial Public Class uctSales
         End If
 
     End Sub
+#End If
 
 End Class
 

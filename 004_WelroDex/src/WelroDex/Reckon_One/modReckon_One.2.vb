@@ -176,12 +176,12 @@ Partial Public Module modReckon_One
         If EmployeeData.EmployeeData.PaySetup Is Nothing Then
             outError = "Employee " & EmployeeData.FirstNameBranchName & " " & EmployeeData.SurnameBusinessName & CStr(GetStringResource(276560))
             Return Nothing
-        ElseIf EmployeeData.EmployeeData.PaySetup.Earnings.Length = 0 Then
+        ElseIf EmployeeData.EmployeeData.PaySetup.Earnings.Count = 0 Then
             outError = "Employee " & EmployeeData.FirstNameBranchName & " " & EmployeeData.SurnameBusinessName & " has no Current Pay Details."
             Return Nothing
         End If
 
-        end1 = EmployeeData.EmployeeData.PaySetup.Earnings.Length - 1
+        end1 = EmployeeData.EmployeeData.PaySetup.Earnings.Count - 1
         ' The loop does not stop at a match, so every earnings line with this id is checked. If
         ' none matches, the record is sent back unchanged.
         For cnt = 0 To end1
@@ -196,7 +196,7 @@ Partial Public Module modReckon_One
             End If
         Next
         ' The whole employee record read above is sent back, not just the changed rate.
-        EmployeeDetails = JSONUtils.JSON_Serialiser(EmployeeData)
+        EmployeeDetails = JSONUtils.JSON_Serialise(EmployeeData)
 
         If Not SendApiRequest(form, CStr(GetStringResource(276522)) & EmployeeID, CStr(GetStringResource(25028)), "", True, EmployeeDetails, outError, False, 1, 0, False, False) Then
             Return False

@@ -213,7 +213,7 @@ repeatThis:
         LastAuthError = ""
 
         ' The debug list is opened only for a system engineer.
-        If _comodFiles.Access.IsSystemEngineerLoggedIn = True Then
+        If _comodFiles.Access.LoggedInAsSystemEngineer() = True Then
 
             If gfrmDebugAPI Is Nothing OrElse gfrmDebugAPI.IsDisposed = True Then
                 gfrmDebugAPI = New frmDebugAPI
