@@ -18,6 +18,8 @@ Partial Module ControlHelpers
             If control IsNot Nothing Then control.PerformLayout()
         End Sub
 
+
+
         ''' <summary>Reads every bound value of the control again from its data source.</summary>
         Public Shared Sub RefreshBindings(ByVal control As Control)
             If control Is Nothing Then Exit Sub

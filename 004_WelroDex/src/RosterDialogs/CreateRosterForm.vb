@@ -22,6 +22,26 @@ Partial Friend Class CreateRosterForm
     Public SelectedProfile As String = ""
     Public TemplateName As String = ""
 
+    ''' <summary>
+    ''' The template the new roster is copied from: the one picked in the template list, set only
+    ''' when that option is chosen (empty otherwise). RosterCopyForm sets it as CopyFromName in
+    ''' the same step where this form sets SelectedProfile.
+    ''' </summary>
+    Public ReadOnly Property CopyFrom As String
+        Get
+            Return SelectedProfile
+        End Get
+    End Property
+
+    Public Property CopyFromName As String
+        Get
+            Return SelectedProfile
+        End Get
+        Set(ByVal value As String)
+            SelectedProfile = value
+        End Set
+    End Property
+
 	Protected Sub New()
 		MyBase.New()
 

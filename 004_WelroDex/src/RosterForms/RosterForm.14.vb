@@ -337,11 +337,11 @@ Partial Friend Class RosterForm
                 Exit Sub
             End If
 
-            BuildRoster(App.RosterHelpers.RosterDate, frmCreate._resetNames, frmCreate.PreviousRosterDate, frmCreate.TemplateName, frmCreate._templateRadioSelected, frmCreate.CopyNames)
+            BuildRoster(App.RosterHelpers.RosterDate, frmCreate._resetNames, frmCreate.PreviousRosterDate, frmCreate.CopyFrom, frmCreate._templateRadioSelected, frmCreate.CopyNames)
 
             ' _isLoading is set at the end only if names were reset, a copy source was chosen, or
             ' the template radio was selected.
-            If frmCreate._resetNames = True OrElse frmCreate.TemplateName <> "" OrElse frmCreate._templateRadioSelected = True Then
+            If frmCreate._resetNames = True OrElse frmCreate.CopyFrom <> "" OrElse frmCreate._templateRadioSelected = True Then
                 blnLoading = True
             End If
 

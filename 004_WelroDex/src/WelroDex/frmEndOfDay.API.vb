@@ -579,6 +579,11 @@ HookEvents:
     Private Sub LoadEndOfDay()
     End Sub
 
+    ' The panel the time strip sits on (UpdateBrandTheme colours it with the rows' panel).
+    Friend Shared Function ReadTimeStripParent(ByVal target As Object) As Object
+        Return DirectCast(target, frmEndOfDay_API).GetTimeStripParent()
+    End Function
+
     Friend Shared Function GetInstructionLabel(ByVal target As Object) As Object
         Return DirectCast(target, frmEndOfDay_API).lblInstruct
     End Function

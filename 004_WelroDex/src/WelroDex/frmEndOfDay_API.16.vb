@@ -81,7 +81,7 @@ Partial Public Class frmEndOfDay_API
                                                         , mtTimesheetStartDate _
                                                         , chkCostPerShift.Checked _
                                                         , _workingTimesheet _
-                                                        , CreateRosterFromTimesheet(_currentRoster, lsStaffCode) _
+                                                        , GetStaffEndOfDay(_currentRoster, lsStaffCode) _
                                                         , _awardBase _
                                                         , Not IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate) _
                                                         , laAwardTransitionerAPI _
@@ -122,9 +122,10 @@ Partial Public Class frmEndOfDay_API
     ''' Fills ret with the day's timesheet shifts for every confirmed day, so the award spreads
     ''' fixed hours over what was worked rather than what was rostered. Unconfirmed days keep the
     ''' roster's shifts. An empty staff code copies every staff member's shifts. The day being
-    ''' shown is then marked confirmed.
+    ''' shown is then marked confirmed. frmEndOfDay_API_Faster does the same as
+    ''' CreateRosterFromTimesheet, in the same argument of AllocatePaidShiftsToPayMinutesForRow.
     ''' </summary>
-    Private Function CreateRosterFromTimesheet(ByVal ret As Roster, Optional ByVal sStaffCode As String = "") As Roster
+    Private Function GetStaffEndOfDay(ByVal ret As Roster, Optional ByVal sStaffCode As String = "") As Roster
         ' A fortnightly timesheet covers days 0 to 13, otherwise days 0 to 6.
         Dim iMaxDayNumber As Integer = If(IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), 13, 6)
         For dayNumber As Integer = 0 To iMaxDayNumber

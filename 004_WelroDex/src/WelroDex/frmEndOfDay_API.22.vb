@@ -165,7 +165,7 @@ Partial Public Class frmEndOfDay_API
 
         GetShiftControlParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
 
-        GetTimeStripParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
+        CType(ReadTimeStripParent(Me), Control).BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
 
         If HeaderLabels Is Nothing Then
             Exit Sub

@@ -121,8 +121,8 @@ Partial Public Class frmEndOfDay_API_Faster
     End Function
 
     Public Sub UpdateBrandTheme()
-        GetShiftControlParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
-        GetTimeStripParent().BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
+        AssignBackColor(GetShiftParentControl(Me), NewLook.Colours.modNewLookColours.REBRAND_BG)
+        AssignBackColor(GetTimeStripParent2(Me), NewLook.Colours.modNewLookColours.REBRAND_BG)
 
         ' The parent backgrounds are set even before any rows exist.
         If ClockLabels Is Nothing Then Exit Sub

@@ -231,5 +231,19 @@ Partial Public Class frmEndOfDay_API_Faster
 
     Private Sub CompleteDayChange()
     End Sub
+
+    ' The panels that hold the staff rows and the time strip (frmEndOfDay_API's UpdateBrandTheme
+    ' colours the same two through GetShiftControlParent and GetTimeStripParent).
+    Friend Shared Function GetShiftParentControl(ByVal target As Object) As Control
+        Return DirectCast(target, frmEndOfDay_API_Faster).GetShiftControlParent()
+    End Function
+
+    Friend Shared Function GetTimeStripParent2(ByVal target As Object) As Control
+        Return DirectCast(target, frmEndOfDay_API_Faster).GetTimeStripParent()
+    End Function
+
+    Friend Shared Sub AssignBackColor(ByVal target As Object, ByVal value As Color)
+        DirectCast(target, Control).BackColor = value
+    End Sub
 End Class
 End Namespace

@@ -154,7 +154,7 @@ Partial Public Class frmNewComboPopup
             Exit Sub
         End If
 
-        ControlTools.ControlLayout.Apply(fpnlList)
+        ControlTools.ControlLayout.Configure(fpnlList)
         fpnlList.SuspendLayout()
         Me._isDirty = True
 
@@ -177,7 +177,7 @@ Partial Public Class frmNewComboPopup
             Next
         End If
 
-        ControlTools.ControlLayout.Apply(fpnlList)
+        ControlTools.ControlLayout.Configure(fpnlList)
 
         RemoveHandler Me.chkSelectAll.CheckedChanged, AddressOf InitializeCheckBoxes
 

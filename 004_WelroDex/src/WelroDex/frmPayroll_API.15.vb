@@ -80,14 +80,14 @@ Partial Public Class frmPayroll_API
                  enmPayrollFormat.ATTACHE_SINGLE_FILE, enmPayrollFormat.XERO_API, enmPayrollFormat.RECKON, enmPayrollFormat.E_PAYDAY_CSV
                 ' If the dialog returns Nothing, both names stay empty and the run still goes on
                 ' to the store checks.
-                db = PayrollExporter.CreateDB(Me, GarvidexSettings.PayrollFormat)
+                db = ShowPayrollFormatDialog(Me, GarvidexSettings.PayrollFormat)
                 If db IsNot Nothing Then
                     FileFormat = db.OutputType()
                     FileFormatForFolder = PayrollExporter.GetAppTitle(db)
                 End If
 
             Case Else
-                db = PayrollExporter.CreateDB(Me, GarvidexSettings.PayrollFormat)
+                db = ShowPayrollFormatDialog(Me, GarvidexSettings.PayrollFormat)
                 If db IsNot Nothing Then
                     FileFormat = db.OutputType()
                     FileFormatForFolder = PayrollExporter.GetAppTitle(db)

@@ -84,7 +84,7 @@ Partial Public Class frmPayroll_API
             Case Else
                 ' If this returns Nothing, the labels and the compare button's visibility are left
                 ' as they were.
-                xDB = CType(PayrollExporter.CreateDB(Me, GarviDex.PayrollFormat), PayrollExporter.IAppInfo)
+                xDB = CType(ShowPayrollFormatDialog(Me, GarviDex.PayrollFormat), PayrollExporter.IAppInfo)
 
                 If xDB IsNot Nothing Then
                     btnGO.Text = xDB.CentralisedPayrollButtonText(False)

@@ -125,5 +125,10 @@ Partial Public Class frmPayroll_API
     Friend Shared Function ConcatenateStrings(ByVal values As Object) As Object
         Return Global.WelroDex.frmSMSSend.ConcatStringArray(values)
     End Function
+
+    ' The exporter of the payroll format (its database object), as the staff edit form opens it.
+    Friend Shared Function ShowPayrollFormatDialog(ByVal form As Form, ByVal payrollFormat As modEnums.enmPayrollFormat) As PayrollExporter.IAppInfo
+        Return PayrollExporter.CreateDB(form, payrollFormat)
+    End Function
 End Class
 End Namespace

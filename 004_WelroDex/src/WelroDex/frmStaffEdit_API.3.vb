@@ -149,7 +149,7 @@ Partial Public Class frmStaffEdit_API : Inherits System.Windows.Forms.Form
             ' or this person is non-payroll.
             DisableControlsUnavailableAtSiteUnderCentral(_comodFiles.GarviDex.SiteMaintainsAccruals OrElse stfMemberToChange.IsNonPayroll)
         Else
-            Dim payrollApp As PayrollExporter.IAppInfo = PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.PayrollFormat)
+            Dim payrollApp As PayrollExporter.IAppInfo = OpenPayrollFormat(Me, _comodFiles.GarviDex.PayrollFormat)
             ' If the payroll format does not open, the refresh button keeps its designer
             ' visibility.
             If payrollApp IsNot Nothing Then
@@ -157,7 +157,7 @@ Partial Public Class frmStaffEdit_API : Inherits System.Windows.Forms.Form
             End If
 
             If _comodFiles.GarviDex.RunningParallelPayrolls Then
-                Dim parallelApp As PayrollExporter.IAppInfo = PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.ParallelPayrollFormat)
+                Dim parallelApp As PayrollExporter.IAppInfo = OpenPayrollFormat(Me, _comodFiles.GarviDex.ParallelPayrollFormat)
                 If parallelApp IsNot Nothing Then
                     Me.btnDBParallelRefresh.Visible = CanRefreshTimesheetColumnCodes(parallelApp)
                 End If

@@ -105,7 +105,7 @@ Partial Public Class frmStaffEdit_API
             SetControlVisible(GetParallelPayrollCodeBox(Me), False)
         End If
 
-        oPayrollFormat = DirectCast(PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.PayrollFormat), PayrollExporter.IAppInfo)
+        oPayrollFormat = DirectCast(OpenPayrollFormat(Me, _comodFiles.GarviDex.PayrollFormat), PayrollExporter.IAppInfo)
         ' With no payroll format opened, the refresh button is always hidden.
         If oPayrollFormat IsNot Nothing Then
             sButtonTitle = ""
@@ -117,7 +117,7 @@ Partial Public Class frmStaffEdit_API
         End If
 
         If _comodFiles.GarviDex.RunningParallelPayrolls Then
-            oParallelPayrollFormat = DirectCast(PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
+            oParallelPayrollFormat = DirectCast(OpenPayrollFormat(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
             If oParallelPayrollFormat Is Nothing Then
                 btnDBParallelRefresh.Visible = False
             Else
@@ -182,7 +182,7 @@ Partial Public Class frmStaffEdit_API
                 Case modEnums.enmPayrollFormat.ATTACHE, modEnums.enmPayrollFormat.ATTACHE_BI
                     DirectCast(GetUsrColumns(grdRates), uctGrid.columnAddInfo).Add(110, StringResources2.StringTable.GetMessageText(136974), uctGrid.enumType.TEXT, False, Nothing, Nothing)
                 Case Else
-                    oParallelDB = DirectCast(PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
+                    oParallelDB = DirectCast(OpenPayrollFormat(Me, _comodFiles.GarviDex.ParallelPayrollFormat), PayrollExporter.IAppInfo)
                     If oParallelDB Is Nothing Then
                         DirectCast(GetUsrColumns(GetRatesGrid(Me)), uctGrid.columnAddInfo).Add(110, "", uctGrid.enumType.TEXT, False, Nothing, Nothing)
                         SetColumnInfoVisible(GetUsrColumn(grdRates, 3), False)

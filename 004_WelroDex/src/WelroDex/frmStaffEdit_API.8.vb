@@ -201,7 +201,7 @@ Partial Public Class frmStaffEdit_API
         Dim bHasParallelColumn As Boolean
         Dim dbParallel As PayrollExporter.IAppInfo
 
-        dbMain = PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.PayrollFormat)
+        dbMain = OpenPayrollFormat(_comodFiles.GarviDex.PayrollFormat)
         ' The code list is skipped unless a payroll format opens and reports a timesheet column.
         bSkipList = True
 
@@ -222,7 +222,7 @@ Partial Public Class frmStaffEdit_API
         End If
 
         If _comodFiles.GarviDex.RunningParallelPayrolls Then
-            dbParallel = PayrollExporter.CreateDB(Me, _comodFiles.GarviDex.ParallelPayrollFormat)
+            dbParallel = OpenPayrollFormat(_comodFiles.GarviDex.ParallelPayrollFormat)
             bSkipParallelList = True
 
             If dbParallel IsNot Nothing Then

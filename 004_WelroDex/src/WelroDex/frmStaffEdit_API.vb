@@ -1212,6 +1212,15 @@ Partial Public Class frmStaffEdit_API
         Return value.ToShortDateString()
     End Function
 
+    ' The exporter of a payroll format (its database object); without a form, this form owns it.
+    Friend Shared Function OpenPayrollFormat(ByVal form As Form, ByVal payrollFormat As modEnums.enmPayrollFormat) As PayrollExporter.IAppInfo
+        Return PayrollExporter.CreateDB(form, payrollFormat)
+    End Function
+
+    Friend Function OpenPayrollFormat(ByVal payrollFormat As modEnums.enmPayrollFormat) As PayrollExporter.IAppInfo
+        Return PayrollExporter.CreateDB(Me, payrollFormat)
+    End Function
+
     ' An entitlement as listed: its alias, or its name where it has none.
     Friend Shared Function GetEntitleDisplayName(ByVal entitle As Object) As Object
         Return DirectCast(entitle, clGroups.clEntitle).ToString()
