@@ -539,6 +539,13 @@ Namespace C1.Win.C1FlexGrid
             Return Insert(Count)
         End Function
 
+        ' Appends the given number of rows at the end of the collection.
+        Public Sub Add(count As Integer)
+            For i As Integer = 1 To count
+                Add()
+            Next
+        End Sub
+
         Public Function Insert(index As Integer) As Row
             Return CType(InsertItem(index, New Row()), Row)
         End Function
@@ -627,6 +634,13 @@ Namespace C1.Win.C1FlexGrid
         Public Function Add() As Column
             Return Insert(Count)
         End Function
+
+        ' Appends the given number of columns at the end of the collection.
+        Public Sub Add(count As Integer)
+            For i As Integer = 1 To count
+                Add()
+            Next
+        End Sub
 
         Public Function Insert(index As Integer) As Column
             Return CType(InsertItem(index, New Column()), Column)

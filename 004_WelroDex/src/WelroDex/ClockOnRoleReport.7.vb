@@ -69,7 +69,7 @@ Partial Public Class ClockOnRoleReport
             Dim sServer As String = AppCredentials.Server
             Dim sUser As String = AppCredentials.Username
             Dim sCode As String = AppCredentials.InstallCode
-            Dim sDB As String = GarviDex
+            Dim sDB As clGarviDexSettings = GarviDex
 
             ' If any command-line arguments are given, at least five are expected, because indexes
             ' 3 and 4 are read.

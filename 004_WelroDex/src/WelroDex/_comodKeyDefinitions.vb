@@ -1,8 +1,9 @@
 Namespace WelroDex
 ''' <summary>
-''' Fixed key formats the program's stored values are written in.
+''' Fixed key formats the program's stored values are written in. A class, not a module, so that
+''' its members are reached only by qualified name and DateFormat does not hide VB's DateFormat.
 ''' </summary>
-Public Module _comodKeyDefinitions
+Public NotInheritable Class _comodKeyDefinitions
 
     ''' <summary>
     ''' The date-only form the overtime cycle start dates are read back through (ISO order, so
@@ -10,5 +11,5 @@ Public Module _comodKeyDefinitions
     ''' </summary>
     Public Const DateFormat As String = "yyyy-MM-dd"
 
-End Module
+End Class
 End Namespace

@@ -1,5 +1,9 @@
 Namespace WelroDex
 Partial Public Module _comodMain
+    ' The second meal column's name is a hidden text of the first commit and is not rebuilt: it
+    ' stays empty, so only the "BRK" column counts as a meal column.
+    Private ReadOnly sHSRs As String = String.Empty
+
     Public Function TimesheetsByHourType(ByVal mtStartDate As Date, ByVal mSubUse As clSubmitted, ByVal msFullSiteName As String, ByVal mStaff As clStaff, mStaffExt As clStaffExt, ByVal payUse As clGroups.clPayGroup, IsWeeklyTimesheet As Boolean) As clPrintData.SectionDetail
         ' The end date is start + 6 for a week or start + 13 for a fortnight. For example, a start
         ' of 01/03 ends on 07/03 or on 14/03.

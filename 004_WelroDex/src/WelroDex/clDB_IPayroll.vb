@@ -507,5 +507,15 @@ RETURN_FALSE:
 
     End Function
 
+    ''' <summary>
+    ''' The awards page's pay-category type names that count as leave in Write_Timesheet. They are
+    ''' hidden texts of the first commit and are not rebuilt: they stay empty.
+    ''' </summary>
+    Private NotInheritable Class pgeAwards
+        Public Shared ReadOnly PayCatType As String = String.Empty
+        Public Shared ReadOnly PayCatTypeLeaveLoading As String = String.Empty
+        Public Shared ReadOnly PayCatTypeLeavePayout As String = String.Empty
+    End Class
+
 End Class
 End Namespace

@@ -153,6 +153,10 @@ Namespace WelroDex
         Public SiteName As String
     End Class
     <Serializable()> Public Class MyobSettings
+        ' The marker that opens a centralised payroll item's category ("marker~code~grouping") is a
+        ' hidden text of the first commit and is not rebuilt: it stays empty.
+        Public Shared ReadOnly sCentralisedPayrollItem As String = String.Empty
+
         Sub New()
             Me.CompanyFiles = New List(Of clCoFile)
             Me.MapPerPayGroup = New List(Of clMapPerPayGroup)

@@ -70,6 +70,12 @@ Public Class clGroups
         Public UseNewPHRules As Boolean
         Public UsesTravelLog As Boolean
         Public LogBookTSCol As String
+        ''' <summary>
+        ''' Whether the pay group applies location-wide, so that the accrual mapping form lists the
+        ''' pay group batches under it. The API's pay group carries no such setting, so nothing sets
+        ''' it and it stays False.
+        ''' </summary>
+        Public SiteLocationWide As Boolean
 
         Public Sub New()
             Columns = New List(Of clColumn)

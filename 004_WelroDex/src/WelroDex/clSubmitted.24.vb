@@ -119,6 +119,15 @@ Namespace WelroDex
                 Me.optAllow = optAllow ' no array addressing problems as an object, held in underlying source
             End Sub
 
+            ''' <summary>
+            ''' A split with only its span, role and department (the third argument, as the
+            ''' placeholder splits pass their pay name): no allowance, overtime, public holiday or
+            ''' optional allowances.
+            ''' </summary>
+            Public Sub New(ByVal Span As clPeriod, Optional ByVal RoleType As String = "", Optional ByVal Department As String = "")
+                Me.New(Span, RoleType, Department, "", False, False, Nothing)
+            End Sub
+
 
             ' 23/10/14 annualleave lunches
             Public Function GetWage(ByVal IncludeDespiteHideInBudget As Boolean,

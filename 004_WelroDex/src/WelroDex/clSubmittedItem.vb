@@ -144,6 +144,51 @@ Public Class clSubmittedItem
     End Class
 
     Public customisedAward As CustomisedAward
+
+    ''' <summary>
+    ''' Leaves every field at its default and does no main-site lookup.
+    ''' </summary>
+    Public Sub New()
+
+    End Sub
+
+    ''' <summary>
+    ''' The same arguments as frmPayroll_API.PayrollItem's constructor, with the printable sheet in
+    ''' place of the original timesheet. The Main fields start as this site's own login and are
+    ''' replaced by the first site named SeparatePayrollForMainSite.
+    ''' </summary>
+    Public Sub New(ByVal Server As String, ByVal Password As String, ByVal CompanyFile As String, ByVal MYOBAdvanced As clGlobalSettings.MyobSettings.clMYOBAdvanced, ByVal Sheet As clSubmitted, ByVal Timesheet As ObsaTo.Core.Timesheet, ByVal SiteName As String, ByVal FullSiteName As String, ByVal StartDate As Date, ByVal IsWeekly As Boolean, ByVal PayGroupBatchName As String, ByVal MYOBJobNumber As String, ByVal TABSLocationID As String, ByVal SeparatePayrollForMainSite As String, ByVal siteCustomisedAward As CustomisedAward)
+        Me.Server = Server
+        Me.Password = Password
+        Me.CompanyFile = CompanyFile
+        Me.MYOBAdvanced = MYOBAdvanced
+        Me.Sheet = Sheet
+        Me.Timesheet = Timesheet
+        Me.SiteName = SiteName
+        Me.FullSiteName = FullSiteName
+        Me.StartDate = StartDate
+        Me.IsWeekly = IsWeekly
+        Me.PayGroupBatchName = PayGroupBatchName
+        Me.MYOBJobNumber = MYOBJobNumber
+        Me.TABSLocationID = TABSLocationID
+        Me.SeparatePayrollForMainSite = SeparatePayrollForMainSite
+        Me.customisedAward = siteCustomisedAward
+        MainServer = Server
+        MainSiteName = SiteName
+        MainPassword = Password
+
+        If SeparatePayrollForMainSite <> String.Empty Then
+            For I As Integer = 0 To _comodFiles.GarviDex.Sites.Count - 1
+                Dim site As clGarviDexSettings.clSite = _comodFiles.GarviDex.Sites(I)
+                If site.SiteName = SeparatePayrollForMainSite Then
+                    MainServer = site.Server
+                    MainSiteName = site.SiteName
+                    MainPassword = site.Password
+                    Exit Sub
+                End If
+            Next
+        End If
+    End Sub
 End Class
 
 End Namespace

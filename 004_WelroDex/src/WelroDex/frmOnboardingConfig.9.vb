@@ -26,6 +26,8 @@ Partial Public Class frmOnboardingConfig
 
 #Region "Events - Delegates"
 
+    ' left out of the build: nothing calls or joins it, and UserPromptSections.Load stands nowhere.
+#If False Then
     Private Sub HandleFormLoad(sender As Object, e As EventArgs)
         ' Sections are loaded first, then the dropdown is filled and the grid drawn, in that
         ' order.
@@ -41,6 +43,7 @@ Partial Public Class frmOnboardingConfig
         ' Deleting is offered only when at least one section exists to delete.
         btnDeleteSection.Enabled = cmbCustomPromptSections.Items.Count > 0
     End Sub
+#End If
 
     Private Sub HandlePromptSectionChanged(sender As Object, e As EventArgs)
         ' With no sections there is no selected key to look up in _promptSections. The handler

@@ -159,5 +159,54 @@ Partial Public Class frmPayroll_API
         Return True
     End Function
 
+    ''' <summary>
+    ''' Recalculates one store's timesheet from its roster: the fortnight from PeriodStart, or for
+    ''' a weekly timesheet or a store processed weekly the week from WeekTwoStart. Every day not yet
+    ''' confirmed is cleared and refilled from the roster with the shared settings (which the
+    ''' caller has set to the store's business hours), and the timesheet is saved back. With
+    ''' ExcludeStartingEmps, staff who start within the period are left out. Returns False when the
+    ''' roster, the timesheet or the save fails.
+    ''' </summary>
+    Private Function ReadRosters(ByVal Staff As ObsaTo.Core.StaffList, ByVal GarviDexSiteIndex As Integer, ByVal PeriodStart As Date, ByVal WeekTwoStart As Date, ByVal ExcludeStartingEmps As Boolean) As Boolean
+        Dim site As clGarviDexSettings.clSite = _comodFiles.GarviDex.Sites(GarviDexSiteIndex)
+        Dim weekly As Boolean = Not _comodFiles.GarviDex.FortnightlyTimesheet OrElse site.ProcessWeekly
+        Dim startDate As Date = If(weekly, WeekTwoStart, PeriodStart)
+        Dim endDate As Date = startDate.AddDays(If(weekly, 6, 13))
+
+        Dim rosterStaff As New ObsaTo.Core.StaffList
+        For i As Integer = 0 To Staff.Items.Count - 1
+            If ExcludeStartingEmps AndAlso StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.WillStartAfter(Staff.Items(i), startDate.AddDays(-1)) Then Continue For
+            rosterStaff.Items.Add(Staff.Items(i))
+        Next
+
+        If _comodFiles.GarviDex.UsePayGroupBatches AndAlso site.PayGroupBatch <> "" Then
+            _comodSerialise.CentralisedReadPayGroups(site.PayGroupBatch)
+        End If
+        Dim payUse As clGroups.clPayGroup = _comodFiles.Groups.At(startDate)
+
+        Dim origRoster As ObsaTo.Core.Roster = Nothing
+        Dim roster As ObsaTo.Core.Roster = Nothing
+        If Not RosterUtilsv2_0.modAPIRosterv2_0.Read(Me, site.SiteName, startDate, endDate, rosterStaff, origRoster, roster) Then Return False
+
+        Dim origTimesheet As ObsaTo.Core.Timesheet = Nothing
+        Dim timesheet As ObsaTo.Core.Timesheet = Nothing
+        If Not TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(Me, site.SiteName, ObsaTo.Core.TimesheetType.ORIGINAL, startDate, endDate, origTimesheet, timesheet) Then Return False
+
+        For dayIndex As Integer = 0 To (endDate - startDate).Days
+            Dim dayDate As Date = startDate.AddDays(dayIndex)
+            If Not timesheet.Days(dayDate).IsConfirmed Then
+                timesheet.Days(dayDate).Shifts.Clear()
+                TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(timesheet, site.SiteName, rosterStaff, New List(Of String), startDate, dayIndex, roster, Nothing, Nothing, True, True, Nothing, _comodFiles.GarviDex, _comodFiles.SiteSettings, payUse)
+            End If
+        Next
+
+        Dim outError As String = ""
+        If Not TimesheetUtilsv2_0.modAPITimesheetv2_0.Replace(_comodMain.BridaToAPIv2_0, site.SiteName, ObsaTo.Core.TimesheetType.ORIGINAL, timesheet, outError) Then
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, outError, MsgBoxStyle.OkOnly, Nothing)
+            Return False
+        End If
+        Return True
+    End Function
+
 End Class
 End Namespace

@@ -534,5 +534,21 @@ Namespace WelroDex
 
         End Sub
 
+        ' The welcome e-mail's sender, subject and wording are hidden texts of the first commit and
+        ' are not rebuilt: they stay empty.
+        Private Shared ReadOnly WelcomeEmailFrom As String = String.Empty
+        Private Shared ReadOnly WelcomeEmailSubject As String = String.Empty
+        Private Shared ReadOnly WelcomeEmailBody As String = String.Empty
+
+        ''' <summary>
+        ''' Mails a new portal login its welcome through the portal's mail service, to the login's
+        ''' e-mail address. Nothing is sent for a login without an address, or while changes to
+        ''' server data are disabled.
+        ''' </summary>
+        Private Sub SendWelcomeEmail(ByVal sites As cls_WlCustomerSitesList, ByVal login As clPortalLoginRec)
+            If login Is Nothing OrElse String.IsNullOrEmpty(login.StaffEmail) Then Exit Sub
+            modSportal.Send_Emails_ViaSportal(login.StaffEmail, WelcomeEmailFrom, WelcomeEmailSubject, WelcomeEmailBody, Cloud.Session.modSession.DisableChangesToDataOnServer)
+        End Sub
+
     End Class
 End Namespace

@@ -565,6 +565,8 @@ Public Module modEnums
         ACTATEK
         IRISHIELD
         FACE
+        ''' <summary>Every clocking method at once; the clock prompt keeps inter-site clocks for it.</summary>
+        All
     End Enum
 
     <Serializable()> _

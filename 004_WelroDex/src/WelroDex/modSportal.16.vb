@@ -83,6 +83,8 @@ Partial Public Module modSportal
 		Read_By_Employer
 		Dismissed = 98
 		Note_Deleted = 99
+		''' <summary>A private note, which the daily notes do not file as a note for the day itself.</summary>
+		Prinote = 3
 	End Enum
 
 	Public Class SportalSiteInfo

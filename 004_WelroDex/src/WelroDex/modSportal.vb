@@ -334,6 +334,19 @@ Partial Public Module modSportal
 
     Private AuditEmailTo As String
 
+    ' The portal's reporting database that holds the leave codes: its name is a hidden text of the
+    ' first commit and is not rebuilt, so it stays empty.
+    Private ReadOnly gReportingListName As String = String.Empty
+
+    ''' <summary>Reads portal tables: runs the query on the portal and names the table it returns.</summary>
+    Private NotInheritable Class WNCActMgr
+        Public Shared Function ReadData(ByVal sql As String, ByVal tableName As String) As DataTable
+            Dim table As DataTable = Get_SportalTable(sql)
+            If table IsNot Nothing Then table.TableName = tableName
+            Return table
+        End Function
+    End Class
+
     Public Function Get_LeaveActionCodes() As DataTable
 
         Return WNCActMgr.ReadData("SELECT leave_code,description FROM [" + gReportingListName + $"].leave_codes", "leave_codes")

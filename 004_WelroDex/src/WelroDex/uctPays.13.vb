@@ -328,5 +328,23 @@ Partial Friend Class uctPays
 
 #End Region
 
+  ''' <summary>
+  ''' Builds the pays view for the roster the form last handed over (UpdateRosterObjectRef), as
+  ''' the new-look control's LoadRoster does: sizes at the control's own width and height, reads
+  ''' the pays, sets up the tabs and strips, then shows the first rows.
+  ''' </summary>
+  Public Sub InitializePays()
+    ExtInitialise(mRoster, mRosterAPIv1_0, mRosterAPIv2_0, Me.Width, Me.Height)
+    ExtInit()
+    ExtSetupTabAndRosterStrips()
+    RefreshMe(0)
+  End Sub
+
+  ''' <summary>
+  ''' An object the hosting form may hand the pays view; the roster form's designer sets it to
+  ''' Nothing and no code reads it.
+  ''' </summary>
+  Public Property Guest As Object
+
 End Class
 End Namespace

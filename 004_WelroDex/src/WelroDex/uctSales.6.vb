@@ -320,6 +320,57 @@ Partial Public Class uctSales
         ShowTotalLabel()
 
     End Sub
+
+    ''' <summary>
+    ''' Sets the grid layout every row and total method reads: each sales line takes TOTAL_ROWS
+    ''' rows in the order of the row fields (the projected sales row first, the actual sales row
+    ''' second, as the edit handler reads them), and the label, seven days, the week one total,
+    ''' seven days, the week two total and the grand total make columns 0 to 17.
+    ''' </summary>
+    Private Sub InitialiseSharedState()
+        PROJECTED_SALES_ROW = 0
+        ACTUAL_SALES_ROW = 1
+        SALES_VARIANCE_ROW = 2
+        PROJECTED_WAGES_ROW = 3
+        ACTUAL_WAGES_ROW = 4
+        WAGES_VARIANCE_ROW = 5
+        PROJECTED_WAGE_PERCENT_ROW = 6
+        ACTUAL_WAGE_PERCENT_ROW = 7
+        WAGE_PERCENT_VARIANCE_ROW = 8
+        ROSTERED_HOURS_ROW = 9
+        ACTUAL_HOURS_ROW = 10
+        HOURS_VARIANCE_ROW = 11
+        PROJECTED_SALES_PER_LABOUR_HOUR_ROW = 12
+        ACTUAL_SALES_PER_LABOUR_HOUR_ROW = 13
+        SALES_PER_LABOUR_HOUR_VARIANCE_ROW = 14
+        TOTAL_ROWS = 15
+
+        TOTAL_WEEK1_COL = 8
+        TOTAL_WEEK2_COL = 16
+        GRAND_TOTAL_COL = 17
+    End Sub
+
+    ''' <summary>
+    ''' Joins the reload-sales button, the budget wages box and the spread-evenly button that
+    ''' RefreshMe has just set up to their handlers. Each handler is removed before it is added, so
+    ''' a control set up again, or a second call, leaves one subscription.
+    ''' </summary>
+    Private Shared Sub ReleaseGridResources(ByVal target As uctSales)
+        With target
+            If .btnReloadSalesData IsNot Nothing Then
+                RemoveHandler .btnReloadSalesData.Click, AddressOf .btnReloadSalesData_Click
+                AddHandler .btnReloadSalesData.Click, AddressOf .btnReloadSalesData_Click
+            End If
+            If .updTotalBudgetWages IsNot Nothing Then
+                RemoveHandler .updTotalBudgetWages.ValueChanged, AddressOf .updTotalBudgetWages_ValueChanged
+                AddHandler .updTotalBudgetWages.ValueChanged, AddressOf .updTotalBudgetWages_ValueChanged
+            End If
+            If .btnSpreadEvenlyAccross IsNot Nothing Then
+                RemoveHandler .btnSpreadEvenlyAccross.Click, AddressOf .btnSpreadEvenlyAccross_Click
+                AddHandler .btnSpreadEvenlyAccross.Click, AddressOf .btnSpreadEvenlyAccross_Click
+            End If
+        End With
+    End Sub
 #End Region ''Refresh Function
 End Class
 End Namespace

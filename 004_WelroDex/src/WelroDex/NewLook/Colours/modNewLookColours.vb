@@ -256,6 +256,16 @@ Public Module modNewLookColours
             Return Color.FromArgb(167, 0, 97)
         End Get
     End Property
+
+    ''' <summary>
+    ''' The blue of the rebrand (the day strip of the pays view): the program's own deep blue, as
+    ''' BUTTON_BLUE gives it outside the rebrand.
+    ''' </summary>
+    Public ReadOnly Property REBRAND_DEEP_BLUE As Color
+        Get
+            Return Color.FromArgb(31, 107, 158)
+        End Get
+    End Property
 #End Region
 
 End Module
