@@ -118,7 +118,7 @@ Partial Public Module modAPIAwardv2_0
                 Dim midnight As Date = dayDate.AddDays(1)
 
                 ' The splits are paid in time order so the minute count runs through the day.
-                Dim splits As New List(Of Timesheet.Split)(row.Days(iDay).Shift.Splits)
+                Dim splits As New List(Of Timesheet.Split)(row.Days(iDay).Shift.Splits.Cast(Of Timesheet.Split)())
                 splits.Sort(Function(a, b) a.StartTime.CompareTo(b.StartTime))
 
                 For Each split As Timesheet.Split In splits

@@ -61,6 +61,7 @@ Partial Public Module modAPIUserSettingsv2_0
         clSS.SiteLevelSalesByDepartment = uSettings.SiteLevelSalesByDept
         clSS.SnapPaid = uSettings.SnapPaid
         clSS.StartDateOfFirstTimesheet = uSettings.StartDateOfFirstTS
+        clSS.TCP.DefaultPays = New clSiteSettings.clDefaultPay
         ' BreakToler is a value-and-flag pair. Value goes to BreakTolerance and Set goes to
         ' UseBreakTolerance.
         clSS.TCP.DefaultPays.BreakTolerance = uSettings.Time.DefaultPays.BreakToler.Value
