@@ -84,7 +84,7 @@ Public Module _comodFiles
     ''' </summary>
     Public Const sLocationFile As String = "LocationV2.xml"
 
-    Public Paths As clPaths
+    Public Paths As New clPaths
 
     Public AppCredentials As clLocation
 
@@ -108,7 +108,7 @@ Public Module _comodFiles
 
     Public UserSettings As ObsaTo.Core.UserSettings
 
-    Public CustomisedAwardBatches As ObsaTo.Core.CustomisedAwardBatches
+    Public CustomisedAwardBatches As New ObsaTo.Core.CustomisedAwardBatches
 
 End Module
 End Namespace

@@ -1,16 +1,11 @@
 Namespace WelroDex
 ''' <summary>
-''' The main form of the legacy look, which the start opens when the new look is off. The first
-''' commit names it but holds no such form, so the legacy look opens the program's one main form,
-''' with the alert list and alerts button the roster view keeps up to date on it.
+''' The main form of the legacy look, which the start opens when the new look is off: the legacy
+''' roster form (RosterForms.RosterForm) under the name the start and the roster view give it. The
+''' start lays out that form's close, save and delete buttons and menu panel, and the roster view
+''' keeps its alert list and alerts button up to date.
 ''' </summary>
-Public Class frmMain
-    Inherits frmNewLookMain
-
-    ''' <summary>The alerts of the roster shown (uctRosterAPIv2_0.UpdateAlertButton fills it).</summary>
-    Public Alerts As New List(Of modAlert.clsAlertDetail)
-
-    ''' <summary>The button whose caption counts the alerts.</summary>
-    Public WithEvents btnAlerts As New Button
+Friend Class frmMain
+    Inherits RosterForms.RosterForm
 End Class
 End Namespace
