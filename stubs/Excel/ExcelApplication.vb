@@ -1,7 +1,8 @@
 ' Stand-in for Microsoft Excel's automation object, the class CreateObject("Excel.Application") makes:
 ' the application, its open workbooks, and opening, saving and closing a workbook. Workbooks are read
-' and written by ClosedXML, so only Open XML workbooks (.xlsx, .xlsm) can be opened, and SaveAs always
-' writes an Open XML workbook whatever format number it is given. Only the members the program calls.
+' and written by ClosedXML, so only Open XML workbooks can be opened (whatever the file's extension, as Excel
+' looks at the content), and SaveAs always writes an Open XML workbook whatever format number it is given.
+' Only the members the program calls.
 Imports System.Runtime.InteropServices
 Imports ClosedXML.Excel
 
@@ -55,12 +56,15 @@ Namespace Excel
     Public Class Workbook
         Private ReadOnly _owner As Workbooks
         Private ReadOnly _book As XLWorkbook
+        Private ReadOnly _content As IO.MemoryStream
         Private _fileName As String
 
         Friend Sub New(ByVal owner As Workbooks, ByVal fileName As String)
             _owner = owner
             _fileName = fileName
-            _book = New XLWorkbook(fileName)
+            ' Read from the content, not the name: ClosedXML refuses a name that doesn't end in .xlsx/.xlsm.
+            _content = New IO.MemoryStream(IO.File.ReadAllBytes(fileName))
+            _book = New XLWorkbook(_content)
         End Sub
 
         ''' <summary>Writes the workbook to fileName, which it then stands for.</summary>
@@ -73,6 +77,7 @@ Namespace Excel
         Public Sub Close(Optional ByVal saveChanges As Object = Nothing)
             If saveChanges IsNot Nothing AndAlso CBool(saveChanges) Then _book.SaveAs(_fileName)
             _book.Dispose()
+            _content.Dispose()
             _owner.Remove(Me)
         End Sub
     End Class

@@ -62,7 +62,8 @@ Public Class FlexGroupControl
         _groupBar.Padding = New Padding(4)
         Me.Controls.Add(_grid)
         Me.Controls.Add(_groupBar)
-        _styleGroup = _grid.Styles.Add("Group")
+        ' The report forms ask for the group style by the name "grid" (frmRGBaseReport.4.vb).
+        _styleGroup = _grid.Styles.Add("grid")
         AddHandler _grid.AfterSort, AddressOf Grid_AfterSort
         AddHandler _grid.AfterDataRefresh, AddressOf Grid_AfterDataRefresh
     End Sub
@@ -83,7 +84,7 @@ Public Class FlexGroupControl
             _grid.Dock = DockStyle.Fill
             Me.Controls.Add(_grid)
             _grid.BringToFront()
-            _styleGroup = If(_grid.Styles.Contains("Group"), _grid.Styles("Group"), _grid.Styles.Add("Group"))
+            _styleGroup = If(_grid.Styles.Contains("grid"), _grid.Styles("grid"), _grid.Styles.Add("grid"))
             AddHandler _grid.AfterSort, AddressOf Grid_AfterSort
             AddHandler _grid.AfterDataRefresh, AddressOf Grid_AfterDataRefresh
         End Set

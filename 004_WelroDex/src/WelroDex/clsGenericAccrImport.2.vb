@@ -65,6 +65,10 @@ Partial Public Class clsGenericAccrImport
         ErrorList = New List(Of String)
         DataContainer = New C1.Win.C1FlexGrid.C1FlexGrid
         _importState = New ImportState(Staff, GarviDexSettings)
+        ' The import runs as it is made: its callers read ErrorList and AccrualInfo straight after.
+        If TryOpenFile() AndAlso TryLoadGrid() Then
+            TryProcessImport()
+        End If
     End Sub
 
 #Region "Properites"

@@ -30,9 +30,9 @@ Partial Public Class frmRGBaseReport
 
         SetChangeFilters(Collector)
 
-        ' Only steps whose tab page name starts with "Void" accept custom collectors; any other
-        ' step throws before the collector is added.
-        If SST.TabPage.Name.StartsWith("Void") = False Then
+        ' A step whose tab page name starts with "Void" takes no collectors (AddStep names its
+        ' pages "Step n", and every report adds its collectors to those).
+        If SST.TabPage.Name.StartsWith("Void") Then
             Throw New Exception(Global.StringTable.StringTable.GetMessageText(546204))
         End If
 

@@ -1,0 +1,51 @@
+Imports System.IO
+Imports ClosedXML.Excel
+Imports WelroDex
+
+''' <summary>Job 25: accruals imported from an Excel workbook, through the program's own import class.</summary>
+Public Class AccrualImportTests
+
+    <Fact>
+    Public Sub BinaryWorkbook_IsConvertedByExcelAndItsCellsRead()
+        Dim dir As String = Path.Combine(Path.GetTempPath, "accruals-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Try
+            ' The stand-in for Excel reads Open XML only, so the ".xlsb" file holds an .xlsx workbook.
+            Dim made As String = Path.Combine(dir, "made.xlsx")
+            Using wb As New XLWorkbook
+                Dim ws = wb.AddWorksheet("Balances")
+                ws.Cell(1, 1).Value = "Payroll Code"
+                ws.Cell(1, 2).Value = "Annual Leave"
+                ws.Cell(1, 3).Value = "Sick Leave"
+                ws.Cell(2, 1).Value = "E100"
+                ws.Cell(2, 2).Value = 38.5
+                ws.Cell(2, 3).Value = 7.25
+                ws.Cell(3, 1).Value = "E200"
+                ws.Cell(3, 2).Value = 12
+                wb.SaveAs(made)
+            End Using
+            Dim binary As String = Path.Combine(dir, "accruals.xlsb")
+            File.Move(made, binary)
+
+            ' As frmImportAccruals does: convert through Excel, then import the converted file.
+            Dim converted As String = binary
+            Dim errorMsg As String = ""
+            Assert.True(clsGenericAccrImport.ConvertXLSBtoXLSX(binary, converted, errorMsg), errorMsg)
+            Assert.Equal(Path.Combine(dir, "accruals.xlsx"), converted)
+
+            Dim import As New clsGenericAccrImport(clsGenericAccrImport.eFormatType.XLFile, converted, "", modEnums.enmPayrollFormat.WAGELINK, New clStaff,
+                                                   New clsGenericAccrImport.clsFileMapping("Balances", "", clsGenericAccrImport.clsFileMapping.eDataOrientation.Horizontal),
+                                                   Now, "", "harbourcafe", New clGlobalSettings)
+
+            Dim grid = import.DataContainer
+            Assert.Equal("Annual Leave", grid(0, 1))
+            Assert.Equal("E200", grid(2, 0))
+            Assert.Equal(38.5, grid(1, 1))
+            Assert.Equal(7.25, grid(1, 2))
+            Assert.Null(grid(2, 2))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+End Class
