@@ -89,6 +89,7 @@ Namespace C1.Win.C1Input
 
     Public Class C1TextBox
         Inherits TextBox
+        Implements System.ComponentModel.ISupportInitialize
 
         Private ReadOnly _maskInfo As MaskInfo
         Private _settingValue As Boolean
@@ -123,15 +124,24 @@ Namespace C1.Win.C1Input
                 Return ParseValue(Text)
             End Get
             Set(value As Object)
+                Dim before As String = Text
                 _settingValue = True
                 Try
                     Text = FormatValue(value)
                 Finally
                     _settingValue = False
                 End Try
-                RaiseEvent ValueChanged(Me, EventArgs.Empty)
+                ' Raised only when the value changes, so a handler that sets it back ends there.
+                If Text <> before Then RaiseEvent ValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
+
+        ' Designer code brackets its settings with these; nothing here waits for the end.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
 
         Protected Overridable Function ParseValue(text As String) As Object
             Return text

@@ -293,7 +293,12 @@ Module ControlHelpers
     ''' </summary>
     Public Function GetHandCursor() As Cursor
         If _handCursor Is Nothing Then
-            _handCursor = BmpToCursor(AppResources.ImageResources.CursorHand, 32, 32, 6, 0)
+            Try
+                _handCursor = BmpToCursor(AppResources.ImageResources.CursorHand, 32, 32, 6, 0)
+            Catch ex As EntryPointNotFoundException
+                ' No user32 under Mono to make a cursor from the bitmap: the system's hand cursor.
+                _handCursor = Cursors.Hand
+            End Try
         End If
         Return _handCursor
     End Function
@@ -406,11 +411,19 @@ Module ControlHelpers
         Using pfc As New Drawing.Text.PrivateFontCollection
             ' AddMemoryFont needs the data in unmanaged memory, hence the copy.
             Dim fontPtr As IntPtr = Marshal.AllocCoTaskMem(fontData.Length)
-            AddFontMemResourceEx(fontData, fontData.Length, IntPtr.Zero, fontCount)
+            Dim byName As Boolean = False
+            Try
+                AddFontMemResourceEx(fontData, fontData.Length, IntPtr.Zero, fontCount)
+            Catch ex As EntryPointNotFoundException
+                ' No gdi32 under Mono, where a private collection's family has no metrics: the
+                ' family is taken by name (an installed Montserrat, else the default family).
+                byName = True
+            End Try
             Marshal.Copy(fontData, 0, fontPtr, fontData.Length)
             pfc.AddMemoryFont(fontPtr, fontData.Length)
             Marshal.FreeCoTaskMem(fontPtr)
             family = pfc.Families(0)
+            If byName Then family = New FontFamily(family.Name)
         End Using
 
         Return family

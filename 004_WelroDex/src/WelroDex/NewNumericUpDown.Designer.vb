@@ -28,8 +28,14 @@ Partial Class NewNumericUpDown
     ' using the code editor.
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
+        Me.C1NumericEdit1 = New C1.Win.C1Input.C1NumericEdit()
         CType(Me, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
+        '
+        'C1NumericEdit1: the editor the members below read and write, filling the control
+        '
+        Me.C1NumericEdit1.Dock = DockStyle.Fill
+        Me.Controls.Add(Me.C1NumericEdit1)
         '
         'NewNumericUpDown
         '

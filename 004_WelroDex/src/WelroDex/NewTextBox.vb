@@ -12,7 +12,8 @@ Public Class NewTextBox
         Set(ByVal value As System.Drawing.Color)
             MyBase.BackColor = value
             ' Setting ForeColor while the hint shows replaces its grey.
-            Me.C1TextBox1.BackColor = value
+            ' Mono's TextBox constructor sets the colours before InitializeComponent makes the inner box.
+            If Me.C1TextBox1 IsNot Nothing Then Me.C1TextBox1.BackColor = value
         End Set
     End Property
 
@@ -22,7 +23,7 @@ Public Class NewTextBox
         End Get
         Set(ByVal value As System.Drawing.Color)
             MyBase.ForeColor = value
-            Me.C1TextBox1.ForeColor = value
+            If Me.C1TextBox1 IsNot Nothing Then Me.C1TextBox1.ForeColor = value
         End Set
     End Property
 

@@ -21,6 +21,10 @@ Namespace WelroDex.MessageBox
                 Private IconBox As System.Windows.Forms.PictureBox
                 Private _contentPanel As System.Windows.Forms.Panel
 
+                Public Sub New()
+                    InitializeComponent()
+                End Sub
+
                 Private Sub InitializeComponent()
                     Me.Padding = New System.Windows.Forms.Padding(3)
                     Me._components = New System.ComponentModel.Container

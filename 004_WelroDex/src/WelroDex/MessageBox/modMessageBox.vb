@@ -14,7 +14,12 @@ Namespace WelroDex.MessageBox
         Private Sub ResolveOwnerWindow(ByVal owner As IWin32Window)
 
             If owner Is Nothing Then
-                Dim curHWnd As IntPtr = GetForegroundWindow()
+                Dim curHWnd As IntPtr = IntPtr.Zero
+                Try
+                    curHWnd = GetForegroundWindow()
+                Catch ex As EntryPointNotFoundException
+                    ' No user32 under Mono: no foreground window is known, as when none is in front.
+                End Try
                 ' GetForegroundWindow returns zero when no window is in the foreground.
                 ' Control.FromHandle returns Nothing for windows of other processes. In both cases
                 ' owner stays Nothing.
