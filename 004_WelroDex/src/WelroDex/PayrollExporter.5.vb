@@ -88,7 +88,7 @@ Partial Public Class PayrollExporter
         ' and submitted items themselves. Everything after this point, and the caller's objects,
         ' see the parallel codes.
         If RunningParallel = True Then
-            For I As Integer = 0 To StaffAPI.Items.Count - 1
+            For I As Integer = 0 To stfAPI.Items.Count - 1
                 stfAPI.Items(I).ExternalPayrollCode = stfAPI.Items(I).ParallelPayrollCode
             Next
             For I As Integer = 0 To useSubmit.Staff.Count - 1

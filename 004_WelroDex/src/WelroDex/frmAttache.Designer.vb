@@ -99,12 +99,9 @@ Partial Class frmAttache
         Me.grd.Name = "grd"
         Me.grd.Size = New System.Drawing.Size(600, 337)
         Me.grd.TabIndex = 77
-        Me.grd.usrAdvanced = "ColumnCount:=3;Columns[0].Name:=""EmployTypePrefix"";Columns[0].Width:=185;Columns[0" & _
-            "].Tag:=""Matching Term"";Columns[0].usrComplexity:=2;Columns[0].Caption:=""Employee" & _
-            " Type"";Columns[1].Name:=""JobClassContains"";Columns[1].Width:=185;Columns[1].Tag:" & _
-            "=""Matching Term"";Columns[1].usrComplexity:=2;Columns[1].Caption:=""Position"";Colu" & _
-            "mns[2].Name:=""PayGroup"";Columns[2].Width:=185;Columns[2].Tag:=""PayGroup Choice" & _
-            """;Columns[2].usrComplexity:=2;Columns[2].Caption:=""PayGroup"";"
+        ' The three columns in the grid's own form (width, caption, type, read-only, visible a line):
+        ' the employee-type prefix and position as text, the pay group a drop-down list.
+        Me.grd.usrAdvanced = "185" & vbTab & "Employee Type" & vbTab & "0" & vbTab & "0" & vbTab & "1" & vbLf & "185" & vbTab & "Position" & vbTab & "0" & vbTab & "0" & vbTab & "1" & vbLf & "185" & vbTab & "PayGroup" & vbTab & "4" & vbTab & "0" & vbTab & "1"
         Me.grd.usrAllowColumnSort = False
         Me.grd.usrAllowRowDrag = False
         Me.grd.usrColHeaderHeight = 40

@@ -2,6 +2,11 @@ Namespace WelroDex
 Partial Public Class frmExportStaffToXL
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>Builds the form's controls (BuildLayout is its designer part).</summary>
+    Public Sub New()
+        BuildLayout()
+    End Sub
+
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents grdsites As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents chkSelSites As System.Windows.Forms.CheckBox
@@ -24,7 +29,7 @@ Partial Public Class frmExportStaffToXL
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
 
-    Private Sub HandleFormLoad(sender As Object, e As EventArgs)
+    Private Sub HandleFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Turns off the cross-thread access check for every control in the application, so calls
         ' to controls from other threads are not stopped.
         CheckForIllegalCrossThreadCalls = False

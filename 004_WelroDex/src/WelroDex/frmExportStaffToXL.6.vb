@@ -84,17 +84,17 @@ Partial Public Class frmExportStaffToXL
         butRefresh.Left = SplitContainer1.SplitterDistance
     End Sub
 
-    Private Sub AdjustFormTop(sender As Object, e As EventArgs)
+    Private Sub AdjustFormTop(sender As Object, e As EventArgs) Handles Me.Shown
         Helpers2.SkinModule.SkinFormAndFitScreen(Me, True)
         Me.Top = Me.Top + 10000
     End Sub
 
-    Private Sub LoadStaffSafely(sender As Object, e As EventArgs)
+    Private Sub LoadStaffSafely(sender As Object, e As EventArgs) Handles butRefresh.Click
         LoadStaffList()
         MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Staff list refreshed.", MsgBoxStyle.OkOnly, Nothing)
     End Sub
 
-    Private Sub ToggleRowChecks(sender As Object, e As EventArgs)
+    Private Sub ToggleRowChecks(sender As Object, e As EventArgs) Handles chkSelSites.CheckedChanged
         ' The loop starts at 1 because row 0 is the fixed header row. Column 0 holds the check
         ' mark.
         For indx As Integer = 1 To grdsites.Rows.Count - 1
@@ -103,7 +103,7 @@ Partial Public Class frmExportStaffToXL
         Next
     End Sub
 
-    Private Sub OnGridClickSelect(sender As Object, e As EventArgs)
+    Private Sub OnGridClickSelect(sender As Object, e As EventArgs) Handles grdsites.Click
         If grdsites.Col <> 0 Then
             Return
         End If
@@ -112,7 +112,7 @@ Partial Public Class frmExportStaffToXL
         ResetData()
     End Sub
 
-    Private Sub ExportToExcel(sender As Object, e As EventArgs)
+    Private Sub ExportToExcel(sender As Object, e As EventArgs) Handles butSave.Click
         Dim fileName As String
         Dim dlg As SaveFileDialog
         Dim fileUtils As Utils
@@ -172,7 +172,7 @@ Partial Public Class frmExportStaffToXL
         Me.Close()
     End Sub
 
-    Private Sub CopyFieldToGrid(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CopyFieldToGrid(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grdFields.Click
         If grdFields.Col <> 0 Then
             Return
         End If

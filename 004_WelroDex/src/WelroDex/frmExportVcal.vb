@@ -201,8 +201,8 @@ Public Class frmExportVcal
                             todayLeave = _comodFiles.Avail.Available(ThisDate, CInt(DayWeek), wholeDay, staffCode, fullName)
                             ' Only non-empty availability text produces an event.
                             If todayLeave <> "" Then
-                                vAvail.DTEnd = ThisDate.Date.AddHours(9)
-                                vAvail.DTStart = ThisDate.Date.AddHours(10)
+                                vAvail.DTEnd = ThisDate.Date.AddHours(10)
+                                vAvail.DTStart = ThisDate.Date.AddHours(9)
                                 vAvail.Description = todayLeave
                                 vAvail.Location = FullSitename(App.RosterHelpers.DefaultSiteName)
                                 availDept = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, App.RosterHelpers.CurrentStaff(staffIndex).Code)

@@ -1,0 +1,375 @@
+Imports System.IO
+Imports ObsaTo
+Imports WelroDex
+
+''' <summary>
+''' Payroll export (job 21) as the program joins it: the submitted timesheet converted for printing,
+''' then TimesheetExport.ExportHelpers.RunPayrollExport, which hands it to PayrollExporter.PerformExport,
+''' which asks DialogLauncher.PayrollDatabaseFactory for the format's clDB_ class and writes its file.
+''' </summary>
+Public Class PayrollExportTests
+
+    Private Shared ReadOnly Monday As New Date(2025, 3, 3)
+
+    Private Shared Function Person(code As String, payrollCode As String) As Core.StaffListItem
+        Dim s As New Core.StaffListItem With {.PayGroup = "Casual", .BaseHourlyRate = 30, .FirstName = "Ann", .Surname = "Lee", .ExternalPayrollCode = payrollCode}
+        ' The code is the record's id, as the API's data carries it.
+        GetType(Core.APICustomMongoListMember(Of Long)).GetField("_id", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(s, CLng(code))
+        Return s
+    End Function
+
+    Private Shared Function PayGroups() As Core.PayGroups
+        Dim pgs As New Core.PayGroups
+        For Each c In {"Ord", "OT15"}
+            pgs.Current.Columns.Add(New Core.PayGroup.Column With {.Name = c, .Mult = If(c = "Ord", 1, 1.5)})
+        Next
+        pgs.Current.Groups.Add(New Core.Group With {.Name = "Casual"})
+        Return pgs
+    End Function
+
+    ''' <summary>The program's shared state as a site's load leaves it, with a timesheet of the staff.</summary>
+    Private Shared Function Submitted(dir As String, staff As Core.StaffList, ParamArray minutes As Integer()) As clSubmitted
+        Dim gd As New Core.GarviDexSettings
+        gd.Sites.Add(New Core.Site With {.SiteName = "harbourcafe", .FullSiteName = "Harbour Cafe"})
+        WelroDex.Cloud.Session.modSession.Username = "harbourcafe"
+        _comodFiles.GarviDex = WelroDex.GarviDexSettingsUtilsv2_0.modAPIGarviDexSettingsv2_0.ConvertToOldGarviDexFormat(gd, New Core.Departments)
+        _comodFiles.Groups = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertToOldPayGroupsFormat(PayGroups())
+        _comodFiles.StaffAPI = staff
+        _comodFiles.UserSettings = New Core.UserSettings
+        _comodFiles.SiteSettings = WelroDex.UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertToclSiteSettingsForPrinting(_comodFiles.UserSettings)
+        _comodFiles.Depts = New clDepartments
+        _comodFiles.LocOpts = New clLocOpts
+        _comodFiles.LocOpts.Time.Submitting.SubmitToFileLocation = dir
+        Dim ts As New Core.Timesheet(Monday, Monday.AddDays(6))
+        ts.PayGroups = PayGroups().Current
+        For Each s In staff.Items
+            ts.Staff.Add(s)
+        Next
+        ' minutes: day, column, minutes, ... for each of the staff
+        For Each s In staff.Items
+            For i = 0 To minutes.Length - 1 Step 3
+                Dim sh As New Core.Timesheet.Shift With {.StaffCode = s.Code}
+                Dim sp As New Core.Timesheet.Split With {.StartTime = Monday.AddDays(minutes(i)).AddHours(8), .EndTime = Monday.AddDays(minutes(i)).AddHours(16)}
+                sp.TSColumns(minutes(i + 1)).MinsNoSpanTimes1000 = minutes(i + 2) * 1000L
+                sh.Splits.Add(sp)
+                ts.Days(Monday.AddDays(minutes(i))).Shifts.Add(sh)
+            Next
+        Next
+        Return WelroDex.TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(Monday, ts)
+    End Function
+
+    Private Shared Function RunPayrollExport(format As modEnums.enmPayrollFormat, myob As clGlobalSettings.MyobSettings, submitted As clSubmitted) As Boolean
+        Dim settings = _comodFiles.GarviDex
+        settings.PayrollFormat = format
+        Dim helpers = GetType(PayrollExporter).Assembly.GetType("TimesheetExport.ExportHelpers")
+        Return CBool(helpers.GetMethod("RunPayrollExport").Invoke(Nothing, New Object() {Nothing, False, settings, myob, Monday, submitted, Nothing, New Core.PayDetails, False, ""}))
+    End Function
+
+    ''' <summary>
+    ''' One store through the format's clDB_ class as PerformExport and PerformCentralExport run it:
+    ''' the factory's class initialised on the folder, then ExportPayroll; its message comes back.
+    ''' </summary>
+    Private Shared Function ExportStore(dir As String, myob As clGlobalSettings.MyobSettings, staff As Core.StaffList, submitted As clSubmitted, parallel As Boolean, fullSiteName As String) As String
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        Dim db = DirectCast(GetType(PayrollExporter).GetMethod("CreateDB", flags).Invoke(Nothing, {Nothing, _comodFiles.GarviDex.PayrollFormat}), PayrollExporter.IAppInfo)
+        Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+        Return CStr(GetType(PayrollExporter).GetMethod("ExportPayroll", flags).Invoke(New PayrollExporter, New Object() {Nothing, db, parallel, _comodFiles.GarviDex, myob, staff, New Core.PayDetails, fullSiteName, "harbourcafe", "", "", Monday, submitted, "", "", "",
+            _comodMain.enumJobSplitType.NONE, False, True, False, False, False, "", True, False, True, False, New List(Of clGarviDexSettings.clDepartment), False, New clSiteSettings.clAllowances, dir}))
+    End Function
+
+    Private Shared Function Mapped(ParamArray pairs As String()) As clGlobalSettings.MyobSettings
+        Dim m As New clGlobalSettings.MyobSettings
+        m.Mappings = New List(Of clGlobalSettings.MyobSettings.clMapping)
+        For i = 0 To pairs.Length - 1 Step 2
+            m.Mappings.Add(New clGlobalSettings.MyobSettings.clMapping("", "Casual", pairs(i), pairs(i + 1)))
+        Next
+        Return m
+    End Function
+
+    Private Shared Function TempDir() As String
+        Dim dir = Path.Combine(Path.GetTempPath, "payroll-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+
+    Private Shared Function Field(target As Object, name As String) As Object
+        Dim t = target.GetType
+        Do
+            Dim p = t.GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(target)
+            Dim f = t.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(target)
+            t = t.BaseType
+        Loop
+    End Function
+
+    ''' <summary>Runs the form's own handler as its event would.</summary>
+    Private Shared Sub Handle(target As Object, name As String)
+        Dim t = target.GetType
+        Do Until t.GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly) IsNot Nothing
+            t = t.BaseType
+        Loop
+        t.GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly).Invoke(target, {target, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Job 21: a file format's export as the submit to file runs it, PaySauce CSV.</summary>
+    <Fact>
+    Public Sub PaySauceCsvHoldsEachDaysHoursUnderTheMappedCategory()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 450, 1, 0, 480, 1, 1, 90)
+
+            Assert.True(RunPayrollExport(modEnums.enmPayrollFormat.PAY_SAUCE_CSV, Mapped("Ord", "Ordinary", "OT15", "/OT15"), sub1))
+
+            ' Named by the period's last day (this path hands the class no site name).
+            Dim files = Directory.GetFiles(dir)
+            Assert.EndsWith(" ending 09 March 2025.csv", files.Single)
+            ' Not allocated to days: the week's hours stand on its first day; "/" marks a code, not a category.
+            Assert.Equal({"03 Mar 2025, E100, Ordinary, , 15.50, , ", "03 Mar 2025, E100, , OT15, 1.50, , "}, File.ReadAllLines(files(0)))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The calendar frmExportVcal builds for the week (from its own Load and LoadLeave), saved to a
+    ''' file as its Export button saves it once the user has named the file.
+    ''' </summary>
+    Private Shared Function VcalFile(dir As String, availability As Boolean, leave As Boolean) As String
+        Using frm As New frmExportVcal(Monday, Monday.AddDays(6), availability, leave)
+            Handle(frm, "frmExportVcal_Load")
+            DirectCast(Field(frm, "dtFrom"), DateTimePicker).Value = Monday
+            DirectCast(Field(frm, "dtTo"), DateTimePicker).Value = Monday.AddDays(6)
+            frm.LoadLeave()
+            Dim cal = DirectCast(Field(frm, "myLkCal"), vCalendar)
+            cal.Name = frm.FullSitename("")
+            Dim file = Path.Combine(dir, "cal.ics")
+            Assert.True(New Utils().SaveTofile(frm, file, cal.ToString))
+            Return IO.File.ReadAllText(file)
+        End Using
+    End Function
+
+    Private Shared Sub VcalStaff(dir As String)
+        Dim staff As New Core.StaffList
+        staff.Items.Add(Person("1", "E100"))
+        Submitted(dir, staff)
+        GetType(PayrollExporter).Assembly.GetType("App.RosterHelpers").GetField("CurrentStaff").SetValue(Nothing, WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(staff))
+        _comodFiles.Avail = New clAvailability
+        _comodMain.gLeaveDates = New clsLeaveDates
+    End Sub
+
+    ''' <summary>Job 36: the calendar of the staff's unavailability, one event a day, written to the file.</summary>
+    <Fact>
+    Public Sub VcalFileHoldsAnEventForEachUnavailableDay()
+        Dim dir = TempDir()
+        Try
+            VcalStaff(dir)
+            Dim entry = _comodFiles.Avail.Add("1")
+            entry.StartDate = Monday
+            entry.EndDate = Monday.AddDays(1)
+            For Each d In entry.rawDays
+                d.AvailabilityType = enmAvailTypes.NOT_AT_ALL
+            Next
+
+            Dim text = VcalFile(dir, True, False)
+
+            Assert.Contains("X-WR-CALNAME:Harbour Cafe", text)
+            Dim events = text.Split({"BEGIN:VEVENT"}, StringSplitOptions.None).Skip(1).ToArray
+            Assert.Equal(2, events.Length)
+            For d = 0 To 1
+                Assert.Contains("SUMMARY:AnnLee is NOT available on this day.", events(d))
+                Assert.Contains("LOCATION:Harbour Cafe", events(d))
+                Assert.Contains("DTSTART:" & Monday.AddDays(d).ToString("yyyyMMdd") & "T090000", events(d))
+                Assert.Contains("DTEND:" & Monday.AddDays(d).ToString("yyyyMMdd") & "T100000", events(d))
+            Next
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 26: the employee-type mappings listed and saved by frmAttache (its grid filled on Shown, read
+    ''' back on OK), then used as the staff import uses them to place an employee in a pay group.
+    ''' </summary>
+    <Fact>
+    Public Sub AttacheMappingsSavedByTheFormPlaceAnEmployeeInItsPayGroup()
+        Submitted(Path.GetTempPath, New Core.StaffList)
+        Dim gs As New clGlobalSettings
+        gs.Meridian.Add(New clGlobalSettings.clTranslate With {.EmployTypePrefix = "PT", .JobClassContains = "CHEF", .PayGroup = "Casual"})
+        gs.Meridian.Add(New clGlobalSettings.clTranslate With {.EmployTypePrefix = "FT", .JobClassContains = "WAIT", .PayGroup = "Casual"})
+        Using frm As New frmAttache(False, gs)
+            frm.Show()
+            Application.DoEvents()
+            Handle(frm, "btnOK_Click")
+        End Using
+
+        Dim groups = _comodFiles.Groups.GetPayGroupAt(Monday)
+        Assert.Equal({"PT|CHEF|Casual", "FT|WAIT|Casual"}, gs.Meridian.Select(Function(m) m.EmployTypePrefix & "|" & m.JobClassContains & "|" & m.PayGroup).ToArray)
+        Assert.Equal("Casual", gs.AttacheGroupTranslate(groups, "Head Chef", "Part time PT"))
+        Assert.Equal("", gs.AttacheGroupTranslate(groups, "Head Chef", "FT"))
+    End Sub
+
+    ''' <summary>
+    ''' Job 30, as far as it runs here: opening the staff export lists the user's site, ticked, and
+    ''' the fields to export, brings the form back on screen, and leaves Save off until a staff list
+    ''' is loaded (loading reads each site's files from the vendor API; saving goes through a save dialog).
+    ''' </summary>
+    <Fact>
+    Public Sub StaffExportOpensWithTheUsersSiteAndTheFieldsListed()
+        Submitted(Path.GetTempPath, New Core.StaffList)
+        _comodFiles.AppCredentials = New clLocation With {.Server = "srv1", .Username = "harbourcafe"}
+        _comodFiles.Access = New clAccess With {.MainSiteName = "Harbour Cafe"}
+        Using frm As New frmExportStaffToXL
+            frm.Show()
+            Application.DoEvents()
+
+            Dim sites = DirectCast(Field(frm, "grdsites"), C1.Win.C1FlexGrid.C1FlexGrid)
+            Assert.Equal(2, sites.Rows.Count)
+            ' (The hidden key column takes the server and user from the command line when there is one.)
+            Assert.Equal("Harbour Cafe", CStr(sites(1, "F1")))
+            Assert.Equal(True, sites(1, "fBmp"))
+            Dim fields = DirectCast(Field(frm, "grdFields"), C1.Win.C1FlexGrid.C1FlexGrid)
+            Assert.Equal("Work Pattern 1 Name", CStr(fields(1, "FriendlyName")))
+            Assert.True(frm.Top > -5000)
+            Assert.False(DirectCast(Field(frm, "butSave"), Button).Enabled)
+        End Using
+    End Sub
+
+    ' ---- the rules ----
+
+    ''' <summary>
+    ''' Allocated to their own days (as RunPayrollExport asks for PaysOnline when departments are in
+    ''' use), each column's day total is rounded to hundredths and the day's last column takes the
+    ''' remainder, so the day still adds up. The PaysOnline file is named after the company file and
+    ''' the period end.
+    ''' </summary>
+    <Fact>
+    Public Sub HoursAllocatedToDaysKeepEachDaysTotalInTheLastColumn()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 20, 0, 1, 20, 1, 0, 480)
+            Dim myob = Mapped("Ord", "ORD", "OT15", "OT15")
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PAYS_ONLINE
+            Dim item As New clSubmittedItem("", "", "Harbour Cafe", Nothing, sub1, Nothing, "harbourcafe", "Harbour Cafe", Monday, True, "", "", "", "", New Core.CustomisedAward)
+            Dim ok As Boolean
+
+            ' As RunPayrollExport calls it, with AllocTSToDay set.
+            Call New PayrollExporter().PerformExport(Nothing, False, _comodFiles.GarviDex, myob, dir, New Core.PayDetails, staff, item, ok, "", "", _comodMain.enumJobSplitType.NONE, "", "", True, Monday, "", Nothing, False, True, True, False)
+
+            Assert.True(ok)
+            Assert.Equal({"Lee,Ann,ORD,,,03/03/2025,0.33,E100,,,,", "Lee,Ann,OT15,,,03/03/2025,0.34,E100,,,,", "Lee,Ann,ORD,,,04/03/2025,8,E100,,,,"},
+                         File.ReadAllLines(Path.Combine(dir, "Harbour Cafe_20250309.txt")))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Only this site's payroll staff reach the file: staff whose first site is another store, staff
+    ''' off the payroll and staff terminated before the period are left out.
+    ''' </summary>
+    <Fact>
+    Public Sub OnlyThisSitesCurrentPayrollStaffReachTheFile()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            staff.Items.Add(Person("2", "E200"))
+            staff.Items(1).Sites.Add("otherstore")
+            staff.Items.Add(Person("3", "E300"))
+            staff.Items(2).IsNonPayroll = True
+            staff.Items.Add(Person("4", "E400"))
+            staff.Items(3).TerminationDate.Set = True
+            staff.Items(3).TerminationDate.Value = Monday.AddDays(-1)
+            Dim sub1 = Submitted(dir, staff, 0, 0, 60)
+
+            Assert.True(RunPayrollExport(modEnums.enmPayrollFormat.PAY_SAUCE_CSV, Mapped("Ord", "Ordinary"), sub1))
+
+            Assert.Equal({"03 Mar 2025, E100, Ordinary, , 1.00, , "}, File.ReadAllLines(Directory.GetFiles(dir).Single))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A parallel run writes every staff member of the store under the parallel payroll code, also
+    ''' when the store's staff list (a central export's other site) is longer than this site's.
+    ''' </summary>
+    <Fact>
+    Public Sub AParallelRunWritesEachStaffMembersParallelCode()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            staff.Items.Add(Person("2", "E200"))
+            staff.Items(0).ParallelPayrollCode = "P100"
+            staff.Items(1).ParallelPayrollCode = "P200"
+            Dim sub1 = Submitted(dir, staff, 0, 0, 60)
+            _comodFiles.StaffAPI = New Core.StaffList
+            _comodFiles.StaffAPI.Items.Add(staff.Items(0))
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PAY_SAUCE_CSV
+
+            Assert.Equal("", ExportStore(dir, Mapped("Ord", "Ordinary"), staff, sub1, True, "Harbour Cafe"))
+
+            Assert.Equal({"03 Mar 2025, P100, Ordinary, , 1.00, , ", "03 Mar 2025, P200, Ordinary, , 1.00, , "},
+                         File.ReadAllLines(Path.Combine(dir, "Harbour Cafe ending 09 March 2025.csv")))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A day's leave becomes one calendar event from its first split's start to its last split's end,
+    ''' described with the leave type; leave of someone not on the staff list is left out.
+    ''' </summary>
+    <Fact>
+    Public Sub VcalLeaveEventRunsFromTheFirstSplitToTheLast()
+        Dim dir = TempDir()
+        Try
+            VcalStaff(dir)
+            For Each code In {"1", "9"}
+                ' As the program builds a day's leave: the first split makes the shift, the next is added.
+                Dim shift As New modSubmitted.clShiftStruct(New clSubmitted.clPaidSplit(New clPeriod(New clTime(540), New clTime(720)), "Annual Leave", "", "Annual Leave", False, False, Nothing))
+                shift.AddMinutes(New clSubmitted.clPaidSplit(New clPeriod(New clTime(780), New clTime(1020)), "Annual Leave", "", "Annual Leave", False, False, Nothing), False)
+                _comodMain.gLeaveDates.addLeaveDate(New clsLeaveDates.clsLeaveDate(code, Monday.AddDays(2), shift))
+            Next
+
+            Dim events = VcalFile(dir, False, True).Split({"BEGIN:VEVENT"}, StringSplitOptions.None).Skip(1).ToArray
+
+            Assert.Single(events)
+            Assert.Contains("Annual Leave", events(0).Split({"SUMMARY:"}, StringSplitOptions.None)(1).Split(ChrW(10))(0))
+            Assert.Contains("DTSTART:20250305T090000", events(0))
+            Assert.Contains("DTEND:20250305T170000", events(0))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A worked column with no payroll mapping stops the export before any file is written, and the
+    ''' message names the pay group and column (PerformExport shows it; ExportPayroll returns it).
+    ''' </summary>
+    <Fact>
+    Public Sub AnUnmappedColumnStopsTheExportAndNamesTheColumn()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 60, 0, 1, 30)
+            Dim myob = Mapped("Ord", "Ordinary")
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PAY_SAUCE_CSV
+
+            Dim message = ExportStore(dir, myob, staff, sub1, False, "")
+
+            Assert.Contains("Casual - OT15 is required for the column name for this Time Sheet.", message)
+            Assert.Empty(Directory.GetFiles(dir))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+End Class
