@@ -25,17 +25,17 @@ Module EntrySortingModule
         End Sub
 
         ''' <summary>
-        ''' Orders by Time first. On equal times where both are found past the list's first slot, a
-        ''' clock-out comes before a clock-in, and two clock-ins or two clock-outs tie. Any other
-        ''' equal-time pair is ordered by API_ID.
+        ''' Orders by Time first. On equal times where both are found in the entry, a clock-out
+        ''' comes before a clock-in, and two clock-ins or two clock-outs tie. Any other equal-time
+        ''' pair is ordered by API_ID.
         ''' </summary>
         Public Function Compare(ByVal x As ClockTime, ByVal y As ClockTime) As Integer Implements System.Collections.Generic.IComparer(Of ClockTime).Compare
             If x.Time = y.Time Then
                 ''Same time: look up both in the entry's list.
                 Dim indX As Integer = IndexOf(x)
                 Dim indY As Integer = IndexOf(y)
-                If indX > 0 Then
-                    If indY > 0 Then
+                If indX >= 0 Then
+                    If indY >= 0 Then
                         ''A clock-out sorts before a clock-in.
                         If x.IsClockIn = False Then
                             If y.IsClockIn = True Then

@@ -348,7 +348,7 @@ Public Class frmStoreRoles
 
                 If grdRoles.usrRows(iCount).Tag IsNot Nothing AndAlso grdRoles.usrRows(iCount).Tag.ToString <> "" Then
                     If grdRoles.usrRows(iCount).Tag.ToString.Contains("\") Then
-                        Dim GPS As String() = grdRoles.usrRows(iCount).Tag.ToString.Split(","c)
+                        Dim GPS As String() = grdRoles.usrRows(iCount).Tag.ToString.Split("\"c)
 
                         myRet.GPSx = GPS(0)
                         myRet.GPSy = GPS(1)

@@ -1,0 +1,83 @@
+Imports ObsaTo
+Imports WelroDex
+
+''' <summary>Leave (job 34), availability (job 15) and public holidays (job 41) through the program's own classes.</summary>
+Public Class LeaveTests
+
+    Private Shared ReadOnly Monday As New Date(2025, 3, 3)
+
+    Private Shared Function LeaveDay(code As String, d As Date, ParamArray splits As String()) As clsLeaveDates.clsLeaveDate
+        ' Each split is "hh-hh type", added as the leave handler adds a day's paid splits.
+        Dim shift As modSubmitted.clShiftStruct = Nothing
+        For Each s In splits
+            Dim p = s.Split(" "c), h = p(0).Split("-"c)
+            Dim paid As New clSubmitted.clPaidSplit With {.Span = New clPeriod(New clTime(CInt(h(0)), 0), New clTime(CInt(h(1)), 0)), .RoleType = p(1)}
+            If shift Is Nothing Then shift = New modSubmitted.clShiftStruct(paid) Else shift.AddMinutes(paid, False)
+        Next
+        Return New clsLeaveDates.clsLeaveDate(code, d, shift)
+    End Function
+
+    Private Shared Function Hols(d As Date, h1 As Integer, h2 As Integer) As Core.PubHols
+        Dim ph As New Core.PubHols
+        Dim parts As New Core.PubHolDayParts
+        parts.Items.Add(New Core.Period With {.StartTime = New Core.Time(h1, 0), .EndTime = New Core.Time(h2, 0)})
+        ph.Items(d) = parts
+        Return ph
+    End Function
+
+    ' ---- one test a job ----
+
+    ''' <summary>Job 34: a rebooked day replaces the old one; the leave view sums a member's minutes for the dates, by leave type.</summary>
+    <Fact>
+    Public Sub LeaveCalendarRebooksADayAndSumsAMembersLeaveByType()
+        Dim leave As New clsLeaveDates
+        leave.addLeaveDate(LeaveDay("7", Monday, "9-17 Annual"))
+        leave.addLeaveDate(LeaveDay("7", Monday, "9-13 Annual", "13-17 Sick"))
+        leave.addLeaveDate(LeaveDay("7", Monday.AddDays(1), "9-12 Annual"))
+        leave.addLeaveDate(LeaveDay("8", Monday, "9-17 Annual"))
+        Assert.Equal(3, leave.Count)
+        Assert.Equal(2, leave.getLeaveFromStaffAndDate("7", Monday, Monday.AddDays(6)).Count)
+        Assert.Equal(420.0F, leave.getLeaveMinsbyStaffCode("7", Monday, Monday.AddDays(1), "Annual"))
+        Assert.Equal(480.0F, leave.getLeaveMinsbyStaffCode("7", Monday, Monday, ""))
+    End Sub
+
+    ''' <summary>Job 41: a day whose business hours run past midnight takes in the next day's public holiday from midnight.</summary>
+    <Fact>
+    Public Sub PublicHolidayOfTheNextDayCountsFromMidnightWhenTradingRunsLate()
+        Dim gd As New Core.GarviDexSettings
+        gd.BusinessHours.Span.StartTime = New Core.Time(6, 0)
+        gd.BusinessHours.Span.EndTime = New Core.Time(27, 0)
+        Dim parts = WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.GetPHPartsForDay(Monday, Hols(Monday.AddDays(1), 0, 24), New Core.PubHols, False, gd)
+        Assert.Equal(1, parts.Count)
+        Assert.Equal({Monday.AddDays(1), Monday.AddDays(2)}, {parts(0).StartDate, parts(0).EndDate})
+        gd.BusinessHours.Span.EndTime = New Core.Time(22, 0)
+        Assert.Empty(WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.GetPHPartsForDay(Monday, Hols(Monday.AddDays(1), 0, 24), New Core.PubHols, False, gd))
+    End Sub
+
+    ''' <summary>Job 15: availability edited in the program's form is saved as the API's item and read back unchanged.</summary>
+    <Fact>
+    Public Sub AvailabilityEntryRoundTripsThroughTheApiItem()
+        _comodFiles.GarviDex = New clGarviDexSettings
+        Dim e As New clAvailability.Entry With {.StartDate = Monday, .EndDate = Monday.AddDays(27), .FortnightlyCycle = True}
+        e.rawDays(9).AvailabilityType = modEnums.enmAvailTypes.BETWEEN
+        e.rawDays(9).Span = New clPeriod(9, 30, 15, 0)
+        Dim item = WelroDex.AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.ConvertFromEntry(e)
+        Dim back = WelroDex.AvailabilityUtilsv2_0.modAPIAvailabilityv2_0.ConvertEntry(42, item)
+        Assert.Equal("42", back.StaffCode)
+        Assert.True(back.FortnightlyCycle)
+        Assert.Equal(modEnums.enmAvailTypes.BETWEEN, back.rawDays(9).AvailabilityType)
+        Assert.Equal({9, 30, 15, 0}, {back.rawDays(9).Span.StartTime.Hour, back.rawDays(9).Span.StartTime.Minute, back.rawDays(9).Span.EndTime.Hour, back.rawDays(9).Span.EndTime.Minute})
+        Assert.Equal(modEnums.enmAvailTypes.ANY_TIME, back.rawDays(2).AvailabilityType)
+    End Sub
+
+    ' ---- rules ----
+
+    ''' <summary>A local holiday counts as a public holiday; a public one stands without the local list.</summary>
+    <Fact>
+    Public Sub LocalHolidayIsAPublicHolidayToo()
+        Assert.True(WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.IsPubHol(New Core.PubHols, Hols(Monday, 0, 24), Monday))
+        Assert.True(WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.IsPubHol(Hols(Monday, 0, 24), Nothing, Monday))
+        Assert.False(WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.IsPubHol(Hols(Monday, 0, 24), New Core.PubHols, Monday.AddDays(1)))
+    End Sub
+
+End Class

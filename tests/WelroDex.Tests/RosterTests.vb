@@ -1,0 +1,318 @@
+Imports System.Reflection
+Imports ObsaTo
+Imports WelroDex
+
+''' <summary>
+''' Roster, alert, timesheet and clock jobs (5-9, 14, 16-18, 20) through the program's own
+''' calculations, forms and API modules. Many are Friend (modules without Public), so they are
+''' reached by reflection on the program's assembly.
+''' </summary>
+Public Class RosterTests
+    Implements IDisposable
+
+    Private Shared ReadOnly Monday As New Date(2025, 3, 3)
+    Private Const All As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
+
+    Private ReadOnly mCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = mCulture
+    End Sub
+
+    Private Shared Function Run(typeName As String, name As String, ParamArray args As Object()) As Object
+        Return GetType(clStaff).Assembly.GetType(typeName, True).InvokeMember(name, All Or BindingFlags.InvokeMethod, Nothing, Nothing, args)
+    End Function
+
+    Private Shared Function Member(o As Object, name As String, ParamArray args As Object()) As Object
+        Dim t = o.GetType
+        Do While t IsNot Nothing
+            Dim f = t.GetField(name, All Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(o)
+            Dim p = t.GetProperty(name, All Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            Dim m = t.GetMethod(name, All Or BindingFlags.DeclaredOnly)
+            If m IsNot Nothing Then Return m.Invoke(o, If(m.GetParameters.Length = 2 AndAlso args.Length = 0, {o, EventArgs.Empty}, args))
+            t = t.BaseType
+        Loop
+        Throw New MissingMemberException(o.GetType.Name, name)
+    End Function
+
+    Private Shared Function Make(typeName As String, ParamArray args As Object()) As Object
+        Return Activator.CreateInstance(GetType(clStaff).Assembly.GetType(typeName, True), All, Nothing, args, Nothing)
+    End Function
+
+    Private Shared Function Split(day As Integer, h1 As Double, h2 As Double, Optional dept As String = "Shop", Optional role As String = "") As Core.Roster.Split
+        Return New Core.Roster.Split With {.StartTime = Monday.AddDays(day).AddHours(h1), .EndTime = Monday.AddDays(day).AddHours(h2), .Department = dept, .Role = role}
+    End Function
+
+    Private Shared Function Day(ParamArray shifts As Core.Roster.Shift()) As Core.Roster.Day
+        Dim d As New Core.Roster.Day
+        For Each s In shifts
+            d.Shifts.Add(s)
+        Next
+        Return d
+    End Function
+
+    Private Shared Function Shift(code As String, ParamArray splits As Core.Roster.Split()) As Core.Roster.Shift
+        Dim s As New Core.Roster.Shift With {.StaffCode = code}
+        For Each p In splits
+            s.Splits.Add(p)
+        Next
+        Return s
+    End Function
+
+    Private Const Calc = "Rostering.Calculations.RosterCalculations2"
+
+    ''' <summary>Pay group "Casual" paying all time to Ord (OT15 unused), set as the site's groups.</summary>
+    Private Shared Function CasualPay() As Core.PayGroups
+        Dim pgs As New Core.PayGroups
+        For Each c In {"Ord", "OT15"}
+            pgs.Current.Columns.Add(New Core.PayGroup.Column With {.Name = c, .Mult = 1})
+        Next
+        Dim g As New Core.Group With {.Name = "Casual"}
+        g.Rules.Add(New Core.Rule With {.TimeType = Core.ApplicTimeType.ALL_DAY, .Col = "Ord"})
+        pgs.Current.Groups.Add(g)
+        _comodFiles.Groups = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertToOldPayGroupsFormat(pgs)
+        Dim staff As New clStaff
+        staff.Add(New clStaff.Entry With {.Code = "1", .FirstName = "Ann", .Surname = "Lee", .PayGroup = "Casual"})
+        GetType(clStaff).Assembly.GetType("App.RosterHelpers").GetField("CurrentStaff").SetValue(Nothing, staff)
+        Return pgs
+    End Function
+
+    ''' <summary>Globals the dialogs read, as the program's start leaves them.</summary>
+    Private Shared Sub Settings()
+        ' The program's dates are written and read back day-first, as on the sites' machines.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-AU")
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.SiteSettings = New clSiteSettings
+        _comodFiles.LocOpts = New clLocOpts
+        _comodFiles.AppCredentials = New clLocation With {.LocationName = "Back office"}
+        _comodFiles.Depts = New clDepartments
+    End Sub
+
+    ' ---- one test a job ----
+
+    ''' <summary>Job 5: the staff column of the week editor (uctRosterAPIv2_0) sums a member's shifts, less breaks.</summary>
+    <Fact>
+    Public Sub WeekEditorStaffHoursTakeABreakOffEachLongSplit()
+        Dim d = Day(Shift("7", Split(0, 8, 14), Split(0, 15, 18)), Shift("8", Split(0, 8, 17)), Shift("7", Split(0, 19, 21)))
+        ' 360 - 30 (longer than 300), 180, 120: another member's shift is left out.
+        Assert.Equal(630L, Run(Calc, "MinutesRosteredForNamedStaff", d, "7", New List(Of String), True, 300, 30))
+        Assert.Equal(0L, Run(Calc, "MinutesRosteredForNamedStaff", d, "", New List(Of String), True, 300, 30))
+    End Sub
+
+    ''' <summary>Job 8: the sales/budget view's rostered hours of a department count only the roles worked hours count.</summary>
+    <Fact>
+    Public Sub BudgetHoursOfADepartmentCountOnlyCountedRoles()
+        Dim d = Day(Shift("1", Split(0, 8, 12, "Shop", "Sales"), Split(0, 12, 14, "Shop", "Trainee")), Shift("2", Split(0, 9, 10, "Shop"), Split(0, 9, 17, "Bar", "Sales")))
+        Assert.Equal(300L, Run(Calc, "TotalMinutesForRoleAndDepartment", d, "Shop", New List(Of String) From {"Sales"}, False, 0, 0))
+        Assert.Equal(750L, Run(Calc, "TotalMinutesForRoleAndDepartment", d, "", New List(Of String) From {"Sales"}, True, 300, 30))
+    End Sub
+
+    ''' <summary>Job 9: coverage counts the hours rostered within each hour of the day.</summary>
+    <Fact>
+    Public Sub CoverageCountsTheRosteredPartOfAnHour()
+        Dim d = Day(Shift("1", Split(0, 8.5, 12)), Shift("2", Split(0, 9.25, 9.75)), Shift("3", Split(0, 7, 17, "Bar")))
+        Assert.Equal(1.5F, Run(Calc, "OverlapHoursForRoleAndDepartment", d, Monday.AddHours(9), "Shop", New List(Of String)))
+        Assert.Equal(0.5F, Run(Calc, "OverlapHoursForRoleAndDepartment", d, Monday.AddHours(8), "Shop", New List(Of String)))
+    End Sub
+
+    ''' <summary>Job 6: the create wizard suggests the week after the last roster and takes it as the new roster's start.</summary>
+    <Fact>
+    Public Sub CreateRosterWizardStartsTheWeekAfterTheLastRoster()
+        Settings()
+        Using f As Form = CType(Make("RosterDialogs.CreateRosterForm", New List(Of String) From {Monday.ToShortDateString}, New List(Of String), False), Form)
+            Assert.Equal(Monday.AddDays(7), CType(Member(f, "calStartDate"), MonthCalendar).SelectionStart.Date)
+            Member(f, "btnNext_Click")
+            Assert.True(CType(Member(f, "btnCreate"), Button).Enabled)
+            Assert.Equal(Monday.AddDays(7), CDate(GetType(clStaff).Assembly.GetType("App.RosterHelpers").GetField("RosterDate").GetValue(Nothing)).Date)
+        End Using
+    End Sub
+
+    ''' <summary>Runs body against the vendor API stand-in (stubs/ApiServer) on a free port with empty data, signed in as the cafe's key.</summary>
+    Private Shared Sub WithApi(body As Action(Of Core))
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Dim root = IO.Path.GetDirectoryName(GetType(RosterTests).Assembly.Location)
+        Do Until IO.File.Exists(IO.Path.Combine(root, "stubs/ApiServer/start.sh"))
+            root = IO.Path.GetDirectoryName(root)
+            If root Is Nothing Then Throw New Exception("stubs/ApiServer/start.sh not found above the test assembly")
+        Loop
+        Dim data = IO.Path.Combine(IO.Path.GetTempPath, "api-" & Guid.NewGuid.ToString("N"))
+        Dim psi As New Diagnostics.ProcessStartInfo("bash", IO.Path.Combine(root, "stubs/ApiServer/start.sh") & " " & port & " " & data) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using server = Diagnostics.Process.Start(psi)
+            Try
+                Dim api As New Core("hh-cafe-7f3a", "lPiGNredCdLK918mwXqNLTsASjaWiPiOx8PWiJtdUTs=", 0)
+                api.SetRoutingServer(False, server.StandardOutput.ReadLine.Replace("https://", ""))
+                body(api)
+            Finally
+                server.Kill()
+                server.WaitForExit(5000)
+                If IO.Directory.Exists(data) Then IO.Directory.Delete(data, True)
+                ' start.sh gave Mono's listener the certificate for this port only.
+                Dim cert = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "httplistener", CStr(port))
+                IO.File.Delete(cert & ".cer")
+                IO.File.Delete(cert & ".pvk")
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>Job 7: a template saved to the vendor API (the stand-in) is read back by name with its shifts.</summary>
+    <Fact>
+    Public Sub TemplateIsSavedAndReadBackByNameFromTheApi()
+        WithApi(Sub(api)
+                    Dim tpl As New Core.Roster(Monday, Monday.AddDays(6))
+                    tpl.Days(Monday.AddDays(2)).Shifts.Add(Shift("1", Split(2, 9, 17)))
+                    Const T = "WelroDex.RosterUtilsv2_0._Template.modAPITemplate"
+                    Dim w As Object() = {api, New Core.GarviDexSettings, New Core.UserSettings, New Core.StaffList, New Core.PayGroups, "", "harbourcafe", "Summer", Nothing, tpl, ""}
+                    Assert.True(CBool(Run(T, "Write", w)), CStr(w(10)))
+                    Dim r As Object() = {api, "harbourcafe", Monday, Monday.AddDays(6), "Summer", New Core.GarviDexSettings, New Core.UserSettings, New Core.StaffList, New Core.PayGroups, New Core.PubHols, New Core.PubHols, Nothing, Nothing, "", False}
+                    Assert.True(CBool(Run(T, "Read", r)), CStr(r(13)))
+                    Assert.Equal(Monday.AddDays(2).AddHours(17), CType(r(12), Core.Roster).Days(Monday.AddDays(2)).Shifts(0).Splits(0).EndTime)
+                End Sub)
+    End Sub
+
+    ''' <summary>Job 16: end of day marks a worked shift whose paid minutes differ from the rostered ones (rostered less the break).</summary>
+    <Fact>
+    Public Sub EndOfDayComparesPaidMinutesWithRosteredLessBreak()
+        Dim rostered = Shift("1", Split(0, 8, 14))
+        Dim worked As New Core.Timesheet.Shift With {.StaffCode = "1"}
+        worked.Splits.Add(New Core.Timesheet.Split With {.StartTime = Monday.AddHours(8), .EndTime = Monday.AddHours(13.5), .Department = "Shop"})
+        worked.Splits.Add(New Core.Timesheet.Split With {.StartTime = Monday.AddHours(14), .EndTime = Monday.AddHours(15), .Department = "Bar"})
+        Dim shop = New List(Of String) From {"Shop"}
+        Assert.Equal(330, WelroDex.TimesheetUtilsv2_0._Shift.modAPIShift.GetPaidSplitMinutesForDepartment(worked, shop, True))
+        Assert.Equal(330, WelroDex.RosterUtilsv2_0._Shift.modAPIShift.MinutesRostered(rostered, shop, New List(Of String), True, 300, 30))
+    End Sub
+
+    ''' <summary>Job 17: an adjustment typed against a column the member's pay group uses is kept on the timesheet.</summary>
+    <Fact>
+    Public Sub AdjustmentOfAUsedColumnIsKeptOnTheTimesheet()
+        Settings()
+        Dim pgs = CasualPay()
+        _comodFiles.StaffAPI = New Core.StaffList
+        Dim ts As New Core.Timesheet(Monday, Monday.AddDays(6)) With {.PayGroups = pgs.Current}
+        Dim sh As New Core.Timesheet.Shift With {.StaffCode = "1"}
+        sh.Splits.Add(New Core.Timesheet.Split With {.StartTime = Monday.AddHours(8), .EndTime = Monday.AddHours(12)})
+        ts.Days(Monday).Shifts.Add(sh)
+
+        Using f As New frmAdjustments_API(ts, Monday)
+            Dim grid = CType(Member(f, "grdAdjust"), DataGridView)
+            Assert.Equal(1, grid.Rows.Count)
+            Assert.True(grid.Rows(0).Cells(1).ReadOnly)
+            grid.Rows(0).Cells(0).Value = "1.5"
+            Member(f, "btnOK_Click")
+            Assert.False(f.retCancelled)
+        End Using
+        Assert.Equal(1.5F, WelroDex.TimesheetUtilsv2_0._Adjustment.modAPIAdjustment.Hours(ts.Adjustments("1"), 0))
+    End Sub
+
+    ''' <summary>Job 18: a clock-out after midnight is edited as 25:30 of its day and saved back as the next day's 01:30.</summary>
+    <Fact>
+    Public Sub ClockTimeAfterMidnightKeepsItsDayThroughTheEditor()
+        Dim api As New Core.ClockTimes.ClockTime With {.Time = Monday.AddDays(1).AddHours(1.5), .GPSxTimes100000 = -3781234, .Department = "Bar", .LocID = 4}
+        Dim edited = Run("ClockTimeMapping.ClockMapper", "ToRosterClock", api, Monday)
+        Assert.Equal(1530, CType(edited, clClockTimes.clClock).Time.MinutesSinceMidnight)
+        Dim back = CType(Run("ClockTimeMapping.ClockMapper", "ToClockTime", edited, Monday), Core.ClockTimes.ClockTime)
+        Assert.Equal({api.Time, api.GPSxTimes100000, api.LocID}, {CObj(back.Time), CObj(back.GPSxTimes100000), CObj(back.LocID)})
+    End Sub
+
+    ''' <summary>Job 20: the clock-on CSV merge lists the CSV files of the folder and previews the ticked ones joined.</summary>
+    <Fact>
+    Public Sub ClockOnCsvMergePreviewsTheTickedFilesJoined()
+        Settings()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath, "clockcsv-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Try
+            IO.File.WriteAllText(IO.Path.Combine(dir, "Week 1 export.csv"), "1,08:00" & vbCrLf)
+            IO.File.WriteAllText(IO.Path.Combine(dir, "Week 2 export.csv"), "2,09:00" & vbCrLf)
+            IO.File.WriteAllText(IO.Path.Combine(dir, "notes.txt"), "x")
+            Using f As New frmCombineTaldeTecCSV(dir)
+                f.Loadfiles()
+                Dim grid = CType(Member(f, "grdFiles"), C1.Win.C1FlexGrid.C1FlexGrid)
+                Assert.Equal(3, grid.Rows.Count)
+                Assert.Equal(2, f.TimesheetFiles.Count)
+                grid.Rows(1)("Select") = True
+                grid.Rows(2)("Select") = True
+                Member(f, "grdFiles_AfterEdit", Nothing, Nothing)
+                Assert.Equal("1,08:00" & vbLf & "2,09:00" & vbLf, CType(Member(f, "txtResult"), TextBox).Text.Replace(vbCr, ""))
+                Assert.True(CType(Member(f, "btnMerge"), Button).Enabled)
+            End Using
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>Job 14: the roster's alerts name a shift outside the member's availability and the week past their maximum hours.</summary>
+    <Fact>
+    Public Sub RosterAlertsNameUnavailableShiftsAndHoursOverTheMaximum()
+        Settings()
+        CasualPay()
+        _comodFiles.Access = New clAccess
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        Cloud.Session.modSession.Username = "harbourcafe"
+        Dim member As New Core.StaffListItem
+        GetType(Core.StaffListItem).GetField("msCode", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(member, "1")
+        member.MaxHours.Set = True
+        member.MaxHours.Value = 10
+        _comodFiles.StaffAPI = New Core.StaffList
+        _comodFiles.StaffAPI.Items.Add(member)
+        _comodFiles.Avail = New clAvailability
+        Dim avail = _comodFiles.Avail.Add("1")
+        avail.StartDate = Monday.AddDays(-7)
+        avail.EndDate = Monday.AddDays(30)
+        avail.rawDays(1).AvailabilityType = modEnums.enmAvailTypes.NOT_AT_ALL
+
+        Dim roster As New clRoster
+        For i = 0 To 13
+            roster.Days(i).Rows = New clRoster.clRows
+        Next
+        For Each d In {(0, 8, 17), (1, 8, 12)}
+            Dim row As New clRoster.clRow With {.StaffCode = "1"}
+            row.Splits.Add(New clRoster.clSplit(New clPeriod(d.Item2, 0, d.Item3, 0)))
+            roster.Days(d.Item1).Rows.Add(row)
+        Next
+
+        Dim alerts = modAlert.Alert(False, Monday, modEnums.enumRosterType.NORMAL_ROSTER, roster, Nothing, Nothing)
+        Dim tuesday = Monday.AddDays(1).ToString("ddd dd/MM/yyyy")
+        Assert.Contains(alerts, Function(a) a.StaffAlert = "Not Available" AndAlso a.RosterDates.SequenceEqual({tuesday}))
+        Dim over = alerts.Single(Function(a) a.StaffAlert.Contains("Maximum available hours"))
+        Assert.Contains("Over by:- 3.00Hrs", over.StaffAlert)
+        Assert.Equal(2, over.RosterDates.Count)
+    End Sub
+
+    ' ---- rules ----
+
+    ''' <summary>Clock times of an entry sort by time, a clock-out before a clock-in at the same minute, wherever they stood.</summary>
+    <Fact>
+    Public Sub ClockOutSortsBeforeAClockInAtTheSameTime()
+        Dim e As New Core.ClockTimes.Entry
+        For Each t In {(12.0, True), (12.0, False), (9.0, True), (17.0, False)}
+            e.Times.Add(New Core.ClockTimes.ClockTime With {.Time = Monday.AddHours(t.Item1), .IsClockIn = t.Item2})
+        Next
+        Run("ClockTimeOrdering.EntrySortingModule", "SortTimes", e)
+        Assert.Equal({True, False, True, False}, {e.Times(0).IsClockIn, e.Times(1).IsClockIn, e.Times(2).IsClockIn, e.Times(3).IsClockIn})
+        Assert.Equal({9.0, 12.0, 12.0, 17.0}, {e.Times(0).Time.Hour, e.Times(1).Time.Hour, e.Times(2).Time.Hour, e.Times(3).Time.Hour}.Select(Function(h) CDbl(h)))
+    End Sub
+
+    ''' <summary>Clearing the editor's departments from a day (clear day, copy day) drops only the shifts it empties.</summary>
+    <Fact>
+    Public Sub ClearingADepartmentKeepsShiftsWithOtherWork()
+        Dim d = Day(Shift("1", Split(0, 8, 12), Split(0, 13, 15, "Bar")), Shift("2", Split(0, 8, 12)), Shift("3"))
+        Run(Calc, "Clear", d, New List(Of String) From {"Shop"})
+        Assert.Equal(2, d.Shifts.Count)
+        Assert.Equal({"1", "3"}, {d.Shifts(0).StaffCode, d.Shifts(1).StaffCode})
+        Assert.Equal("Bar", d.Shifts(0).Splits(0).Department)
+    End Sub
+
+    ''' <summary>Copying the previous roster (BuildRoster's day copy) keeps an overnight split overnight on the new date and leaves the source alone.</summary>
+    <Fact>
+    Public Sub CopiedDayKeepsAnOvernightSplitAcrossMidnight()
+        Dim d = Day(Shift("1", Split(0, 22, 30)))
+        Dim c = CType(Run("RosterForms.RosterForm", "FilterDayRange", d, Monday, Monday.AddDays(7)), Core.Roster.Day)
+        Assert.Equal({Monday.AddDays(7).AddHours(22), Monday.AddDays(8).AddHours(6)}, {c.Shifts(0).Splits(0).StartTime, c.Shifts(0).Splits(0).EndTime})
+        Assert.Equal(Monday.AddHours(22), d.Shifts(0).Splits(0).StartTime)
+    End Sub
+
+End Class
