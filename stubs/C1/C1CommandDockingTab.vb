@@ -293,6 +293,9 @@ Namespace C1.Win.C1Command
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
             EndUpdate()
+            ' A selection the designer set for a page that its form never added is dropped here, so
+            ' pages a derived form adds later don't take it.
+            _pendingIndex = -1
         End Sub
 
         Public Sub ScrollToSelectedTab()

@@ -57,6 +57,19 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
+        ' The colour of the text in the scrollable cells: the Normal style's own, not one taken
+        ' from the parent control.
+        Public Overrides Property ForeColor As Color
+            Get
+                If _styles Is Nothing Then Return SystemColors.WindowText
+                Return _styles.Normal.ForeColor
+            End Get
+            Set(value As Color)
+                If _styles IsNot Nothing Then _styles.Normal.ForeColor = value
+                Invalidate()
+            End Set
+        End Property
+
         Public ReadOnly Property Styles As CellStyleCollection
             Get
                 Return _styles

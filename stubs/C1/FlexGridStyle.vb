@@ -47,7 +47,7 @@ Namespace C1.Win.C1FlexGrid
         Friend Shared Function DefaultValue(key As String, grid As C1FlexGridBase) As Object
             Select Case key
                 Case "BackColor" : Return If(grid Is Nothing, SystemColors.Window, grid.BackColor)
-                Case "ForeColor" : Return If(grid Is Nothing, SystemColors.WindowText, grid.ForeColor)
+                Case "ForeColor" : Return SystemColors.WindowText
                 Case "Font" : Return If(grid Is Nothing, Control.DefaultFont, grid.Font)
                 Case "TextAlign" : Return TextAlignEnum.GeneralCenter
                 Case "WordWrap" : Return False

@@ -425,6 +425,8 @@ Namespace C1.Win.C1FlexGrid
             End If
             RaiseEvent AfterSelChange(Me, New RangeEventArgs(oldRange, Selection))
             RaiseEvent SelChange(Me, EventArgs.Empty)
+            ' GridChanged also tells of a changed selection (AfterSelChange).
+            RaiseEvent GridChanged(Me, New GridChangedEventArgs(row, col))
         End Sub
 
         Private Function IsSelected(row As Integer, col As Integer) As Boolean

@@ -107,7 +107,7 @@ Public Class FlexGroupControl
 
     ''' <summary>
     ''' The grouping columns, comma separated, outermost first. Setting them regroups the grid and
-    ''' raises GroupsChanged.
+    ''' raises GroupsChanged; the report sets them itself, so this is no customisation by the user.
     ''' </summary>
     Public Property Groups As String
         Get
@@ -124,7 +124,6 @@ Public Class FlexGroupControl
             UpdateGroups()
             ShowGroupBar()
             RaiseEvent GroupsChanged(Me, Groups)
-            RaiseEvent Customised(Me, eCustomisationAction.GroupChange)
         End Set
     End Property
 
@@ -197,9 +196,15 @@ Public Class FlexGroupControl
     ''' <summary>
     ''' Rebuilds the grouping when it is out of date: the group columns are moved to the front in
     ''' order, the rows sorted on them, and a node row inserted for each group at each level, with
-    ''' the sums of the numeric columns when InstantGroupTotalEnabled.
+    ''' each of the report's numeric columns totalled, averaged or counted as its action says.
     ''' </summary>
     Public Sub UpdateGroups()
+        ' The report's private columns (keys such as IDs) are never shown.
+        If PrivateColumnNames IsNot Nothing Then
+            For Each name As String In PrivateColumnNames.Keys
+                If _grid.Cols.IndexOf(name) >= 0 Then _grid.Cols(name).Visible = False
+            Next
+        End If
         If Not _dirty Then Return
         _dirty = False
         _grid.Subtotal(AggregateEnum.Clear)
@@ -217,13 +222,17 @@ Public Class FlexGroupControl
             Return
         End If
         If AllowSorting Then _grid.Sort(SortFlags.Ascending, first, first + level - 1)
+        ' The group columns are hidden by the reports: the group rows show their names in the next one.
+        If first + level < _grid.Cols.Count Then _grid.Tree.Column = first + level
         For l As Integer = 0 To level - 1
             Dim caption As String = If(_showCount, "{0}", "")
             _grid.Subtotal(If(_showCount, AggregateEnum.Count, AggregateEnum.None), l, first, first + l, first + l, caption)
-            If InstantGroupTotalEnabled AndAlso NumericActionColumns IsNot Nothing Then
-                For Each colName As String In NumericActionColumns.Keys
-                    Dim tc As Integer = _grid.Cols.IndexOf(colName)
-                    If tc >= 0 Then _grid.Subtotal(AggregateEnum.Sum, l, first, first + l, tc, caption)
+            If NumericActionColumns IsNot Nothing Then
+                For Each col As clGRidActions.ClColumnProperties In NumericActionColumns.Values
+                    Dim tc As Integer = _grid.Cols.IndexOf(col.ColName)
+                    Dim agg As AggregateEnum = If(col.NumericAction = clGRidActions.ClColumnProperties.ecolNumericActions.Average, AggregateEnum.Average,
+                                                  If(col.NumericAction = clGRidActions.ClColumnProperties.ecolNumericActions.Count, AggregateEnum.Count, AggregateEnum.Sum))
+                    If tc >= 0 Then _grid.Subtotal(agg, l, first, first + l, tc, caption)
                 Next
             End If
         Next
@@ -231,6 +240,14 @@ Public Class FlexGroupControl
             If _grid.Rows(r).IsNode Then _grid.Rows(r).Style = _styleGroup
         Next
         RaiseEvent ShowGridCounts()
+    End Sub
+
+    ''' <summary>
+    ''' The grid takes the room under the group bar, also where the form docks it to the bottom.
+    ''' </summary>
+    Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+        If _grid.Dock = DockStyle.Bottom Then _grid.Height = Math.Max(0, ClientSize.Height - If(_groupBar.Visible, _groupBar.Height, 0))
+        MyBase.OnLayout(e)
     End Sub
 
     Private Sub ShowGroupBar()

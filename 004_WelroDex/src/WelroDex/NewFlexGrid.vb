@@ -10,7 +10,7 @@ Public Class NewFlexGrid
     ' DESCRIPTION: Draws a line along the top of the grid up to the last visible column, and
     '               the bottom and left edges of the area up to the last visible row and column.
     ' ===========================================================================
-    Private Sub Band_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub Band_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' Store the last visible row and column
         Dim row As Integer
         Dim col As Integer

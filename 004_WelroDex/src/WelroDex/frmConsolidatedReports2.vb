@@ -191,7 +191,8 @@ Partial Public Class frmConsolidatedReports2
     End Function
 
     Friend Shared Function GetMainMenuStrip(ByVal target As Object) As Object
-        Return DirectCast(target, Form).MainMenuStrip
+        ' The designer builds mnuStrip and makes it the form's MainMenuStrip only at its end.
+        Return DirectCast(target, frmConsolidatedReports2).mnuStrip
     End Function
 
     Friend Shared Function GetMenuContainerPanel(ByVal target As Object) As Object

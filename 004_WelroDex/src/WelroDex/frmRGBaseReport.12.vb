@@ -159,7 +159,7 @@ Partial Public Class frmRGBaseReport
 
     End Sub
 
-    Public Sub btnPrintPreview_Click(sender As Object, e As EventArgs)
+    Public Sub btnPrintPreview_Click(sender As Object, e As EventArgs) Handles btnPrintPreview.Click
 
         Dim lstTotalText As List(Of String)
         Dim iScratch As Integer = 0

@@ -4,7 +4,7 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits Form
 
-    Public Sub btnPrint_Click(sender As Object, e As EventArgs)
+    Public Sub btnPrint_Click(sender As Object, e As EventArgs) Handles btnPrint.Click
         Dim filterRowShown As Boolean
         EnableMe(False)
         Dim styleNames As List(Of String) = New String() {StringResources2.StringTable.GetMessageText(35890), StringResources2.StringTable.GetMessageText(35868), StringResources2.StringTable.GetMessageText(527410), StringResources2.StringTable.GetMessageText(527432), StringResources2.StringTable.GetMessageText(527454), StringResources2.StringTable.GetMessageText(527476)}.ToList()

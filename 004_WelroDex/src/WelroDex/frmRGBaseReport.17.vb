@@ -13,7 +13,7 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits System.Windows.Forms.Form
 
-    Private Sub ExportReportGrid(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExportReportGrid(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExport.Click
 
         Dim D As SaveFileDialog
         Dim CurrTitle As String

@@ -4,7 +4,7 @@ Namespace WelroDex
 Partial Public Class frmRGBaseReport
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleGroupChanged(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub HandleGroupChanged(ByVal a As Object, ByVal b As System.EventArgs) Handles rdTotalsTop.CheckedChanged
         If a.Checked Then
             ReportGrid.SubtotalPosition = SubtotalPositionEnum.AboveData
             ' Customised is only called when the position actually changes from bottom to top, so
@@ -34,7 +34,7 @@ Partial Public Class frmRGBaseReport
     Private Sub OnFormLoad(ByVal a As Object, ByVal b As System.EventArgs)
     End Sub
 
-    Private Sub ToggleSplitPanel(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub ToggleSplitPanel(ByVal a As Object, ByVal b As System.EventArgs) Handles btnCustomisation.Click
         scReport.Panel1Collapsed = Not scReport.Panel1Collapsed
         If scReport.Panel1Collapsed Then
             btnCustomisation.Text = "Show Criteria"
@@ -44,7 +44,7 @@ Partial Public Class frmRGBaseReport
         Me.Invalidate()
     End Sub
 
-    Private Sub SaveSettingsOnClose(ByVal a As Object, ByVal b As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub SaveSettingsOnClose(ByVal a As Object, ByVal b As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' False is passed only when values were captured and Remember is ticked. Every other case
         ' passes True.
         If ControlValues.Count > 0 Then
@@ -58,11 +58,11 @@ Partial Public Class frmRGBaseReport
         End If
     End Sub
 
-    Private Sub OnLandscapeChanged(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub OnLandscapeChanged(ByVal a As Object, ByVal b As System.EventArgs) Handles chkLandscape.CheckedChanged
         _reportInfo.Landscape = chkLandscape.Checked
     End Sub
 
-    Private Sub OnShrinkToFitChanged(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub OnShrinkToFitChanged(ByVal a As Object, ByVal b As System.EventArgs) Handles chkShrinkToFit.CheckedChanged
         _reportInfo.ShrinkToFit = chkShrinkToFit.Checked
     End Sub
 
@@ -120,7 +120,7 @@ Partial Public Class frmRGBaseReport
 
     End Sub
 
-    Private Sub OnColumnMenuOpening(ByVal a As Object, ByVal b As System.ComponentModel.CancelEventArgs)
+    Private Sub OnColumnMenuOpening(ByVal a As Object, ByVal b As System.ComponentModel.CancelEventArgs) Handles mnuReport.Opening
 
         Dim HideIt As Boolean
         Dim lColName As String
@@ -175,7 +175,7 @@ Partial Public Class frmRGBaseReport
         EnableSaveSettings(True)
     End Sub
 
-    Private Sub LoadSavedSettings(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub LoadSavedSettings(ByVal a As Object, ByVal b As System.EventArgs) Handles btnUseDefaultSelections.Click
         EnableSaveSettings(False)
         ' An empty ID means no custom report. Defaults are restored, and the same fallback runs
         ' when loading a custom report fails.
@@ -198,19 +198,22 @@ Partial Public Class frmRGBaseReport
         EnableSaveSettings(True)
     End Sub
 
-    Private Sub OnShownHideSiteSelection(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub OnShownHideSiteSelection(ByVal a As Object, ByVal b As System.EventArgs) Handles tmrHideSites.Tick
         tmrHideSites.Enabled = False
+        ' The load enabled this timer as it began restoring the saved values; once the form is shown
+        ' they are in place, and the user's changes count as filter changes again.
+        IsRestoring = False
         HideSiteSelectionIfRequired(Me)
     End Sub
 
-    Private Sub AutoSizeGridColumns(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub AutoSizeGridColumns(ByVal a As Object, ByVal b As System.EventArgs) Handles FreezeColumnToolStripMenuItem.Click
         With ReportGrid
             ' Col is zero-based, so Col = 2 gives Frozen = 3.
             .Cols.Frozen = .Col + 1
         End With
     End Sub
 
-    Private Sub ResetGridLayout(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub ResetGridLayout(ByVal a As Object, ByVal b As System.EventArgs) Handles ClearFrozenColumnsToolStripMenuItem.Click
         ' Zero unfreezes every column.
         ReportGrid.Cols.Frozen = 0
     End Sub

@@ -62,7 +62,7 @@ Partial Public Class frmRGBaseReport
         If TypeOf (FromItem) Is C1.Win.C1Command.C1DockingTab Then
             CType(FromItem, C1.Win.C1Command.C1DockingTab).VisualStyle = ToVsStyle
         ElseIf FromItem IsNot Nothing Then
-            For Each obj In FromItem.controlcollection
+            For Each obj In FromItem.Controls
                 SetC1TabVisStyle(obj, ToVsStyle)
             Next
         End If
@@ -73,7 +73,7 @@ Partial Public Class frmRGBaseReport
         If TypeOf (FromItem) Is C1.Win.C1Command.C1DockingTabPage Then
             ' Only the page's direct children become transparent. A control that refuses is logged
             ' and the rest still change.
-            For Each Obj In FromItem.controlcollection
+            For Each Obj In FromItem.Controls
                 Try
                     Obj.Backcolor = System.Drawing.Color.Transparent
                 Catch ex As Exception
@@ -84,7 +84,7 @@ Partial Public Class frmRGBaseReport
         End If
         If FromItem Is Nothing Then Exit Sub
 
-        For Each Obj In FromItem.controlcollection
+        For Each Obj In FromItem.Controls
             SetC1TabPageControlsToTransparent(Obj)
         Next
     End Sub

@@ -140,7 +140,7 @@ Partial Public Class frmRGBaseReport
         AddColToMenu(Nothing, GridActions.NumericActionColumns(Nothing), clGRidActions.ClColumnProperties.ecolNumericActions.Count)
     End Sub
 
-    Private Sub frmRGBaseReport_Load(sender As Object, e As EventArgs)
+    Private Sub frmRGBaseReport_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Loading = True
         PendingState = Me.Location
         Me.Top = Me.Top - 1000
@@ -157,6 +157,8 @@ Partial Public Class frmRGBaseReport
         AddHandler _ReportGroup.Grid.AfterDataRefresh, AddressOf ReportGridLoaded
         AddHandler _ReportGroup.Grid.MouseDown, AddressOf ShowGridContextMenu
         AddHandler _ReportGroup.GridSorted, AddressOf Aftersort
+        ' The wizard follows the tabs once the report's steps are in place (LoadSteps runs before Show).
+        AddHandler C1TabControl.SelectedIndexChanged, AddressOf OnTabSelectionChanged
         AddHandlerForCustomisation()
         LoadCustomReportInfo()
         Loading = False

@@ -88,7 +88,7 @@ Partial Public Class frmRGBaseReport
         End Select
     End Sub
 
-    Private Sub EnsureReportTabVisible(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EnsureReportTabVisible(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNext.Click
         Dim tabindex As Integer = C1TabControl.SelectedIndex
         Dim validstep As Boolean = False
         ' Walks forward to the next visible step. A hidden report tab is made visible when
@@ -108,11 +108,11 @@ Partial Public Class frmRGBaseReport
         C1TabControl.SelectedIndex = tabindex
     End Sub
 
-    Private Sub OnSelectFirstTab(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSelectFirstTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStart.Click
         C1TabControl.SelectedIndex = 0
     End Sub
 
-    Private Sub SelectPreviousVisibleTab(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SelectPreviousVisibleTab(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrevious.Click
         Dim tabindex As Integer = C1TabControl.SelectedIndex
         Dim validstep As Boolean = False
         ' Walks back to the nearest visible step, stopping at the first tab even if it is hidden.

@@ -13,7 +13,7 @@ Partial Public Class frmRGBaseReport
 
 #Region "Form Events"
 
-    Private Sub HandleFormLoad(sender As Object, e As EventArgs)
+    Private Sub HandleFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
 
         SetTabs()
         UpdateNavigationButtons()
@@ -169,7 +169,7 @@ Partial Public Class frmRGBaseReport
 
 #Region "Buttons"
 
-    Private Sub HandleNavigationEvent(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HandleNavigationEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
 
         Me.Close()
 

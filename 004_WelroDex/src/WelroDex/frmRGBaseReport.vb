@@ -32,7 +32,10 @@ Partial Public Class frmRGBaseReport
     Friend WithEvents ReportIdLabel As System.Windows.Forms.Label
     Friend WithEvents RecordCaptionLabel As System.Windows.Forms.Label
     Friend WithEvents ReportSplitContainer As System.Windows.Forms.SplitContainer
+    ' Repeats the designer field _ReportGroup (frmRGBaseReport.Designer.vb), the copy that is built.
+#If False Then
     Friend WithEvents ReportGroupControl As FlexGroupControl
+#End If
     Friend WithEvents ToolTips As System.Windows.Forms.ToolTip
     Friend WithEvents SaveCustomButton As System.Windows.Forms.Button
     Friend WithEvents CustomReportsComboBox As System.Windows.Forms.ComboBox
@@ -50,7 +53,10 @@ Partial Public Class frmRGBaseReport
     Friend WithEvents TotalsBottomRadio As System.Windows.Forms.RadioButton
     Friend WithEvents ReportTabPage As C1.Win.C1Command.C1DockingTabPage
     Friend WithEvents GroupsContextMenu As System.Windows.Forms.ContextMenuStrip
+    ' Repeats btnCustomisation (frmRGBaseReport.2.Designer.vb), the copy that is built.
+#If False Then
     Friend WithEvents CustomisationButton As System.Windows.Forms.ToolStripButton
+#End If
     Friend WithEvents StartPanel As System.Windows.Forms.Panel
     Friend WithEvents FinishedPanel As System.Windows.Forms.Panel
     Friend WithEvents PrintPanel As System.Windows.Forms.Panel
@@ -162,7 +168,7 @@ Partial Public Class frmRGBaseReport
     End Function
 
     Friend Shared Function GetButtonsPanel(ByVal target As Object) As Object
-        Return DirectCast(target, frmRGBaseReport).ButtonsPanel
+        Return DirectCast(target, frmRGBaseReport).pnlButtons
     End Function
 
     Friend Shared Function GetDeptRestrictionsItem(ByVal target As Object) As Object
@@ -170,7 +176,7 @@ Partial Public Class frmRGBaseReport
     End Function
 
     Friend Shared Function GetFinishedPanel(ByVal target As Object) As Object
-        Return DirectCast(target, frmRGBaseReport).FinishedPanel
+        Return DirectCast(target, frmRGBaseReport).pnlFinished
     End Function
 
     Friend Shared Function GetGroupGrid(ByVal target As Object) As Object
@@ -178,11 +184,11 @@ Partial Public Class frmRGBaseReport
     End Function
 
     Friend Shared Function GetLandscapeCheck(ByVal target As Object) As Object
-        Return DirectCast(target, frmRGBaseReport).LandscapeCheckBox
+        Return DirectCast(target, frmRGBaseReport).chkLandscape
     End Function
 
     Friend Shared Function GetPrintPanel(ByVal target As Object) As Object
-        Return DirectCast(target, frmRGBaseReport).PrintPanel
+        Return DirectCast(target, frmRGBaseReport).pnlPrint
     End Function
 
     Friend Shared Function GetReportTab(ByVal target As Object) As Object
@@ -190,11 +196,11 @@ Partial Public Class frmRGBaseReport
     End Function
 
     Friend Shared Function GetShrinkToFitCheck(ByVal target As Object) As Object
-        Return DirectCast(target, frmRGBaseReport).ShrinkToFitCheckBox
+        Return DirectCast(target, frmRGBaseReport).chkShrinkToFit
     End Function
 
     Friend Shared Function GetTabControl(ByVal target As Object) As Object
-        Return DirectCast(target, frmRGBaseReport).ReportTab
+        Return DirectCast(target, frmRGBaseReport).C1TabControl
     End Function
 
     Friend Shared Function IsRestrictDepartments(ByVal target As Object) As Boolean
@@ -202,8 +208,22 @@ Partial Public Class frmRGBaseReport
     End Function
 
     Friend Function GetHideSitesTimer() As Windows.Forms.Timer
-        Return HideSitesTimer
+        ' The designer declares the timer but makes none.
+        If tmrHideSites Is Nothing Then tmrHideSites = New Windows.Forms.Timer(_components)
+        Return tmrHideSites
     End Function
+
+    Friend ReadOnly Property ReportGroupControl As FlexGroupControl
+        Get
+            Return _ReportGroup
+        End Get
+    End Property
+
+    Friend ReadOnly Property CustomisationButton As ToolStripButton
+        Get
+            Return btnCustomisation
+        End Get
+    End Property
 
     ''' <summary>
     ''' The report's message ids have no text table here: the id itself is the message.

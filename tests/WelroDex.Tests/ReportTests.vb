@@ -1,0 +1,160 @@
+Imports System.Data
+Imports WelroDex
+
+''' <summary>
+''' Job 38: the report generator. Reports are opened as the reports menu opens them
+''' (frmConsolidatedReports2.LoadForm: LoadSteps, then Show), each wizard step on a docking tab page,
+''' the last page running the report into its grid (FlexGroupControl).
+''' </summary>
+Public Class ReportTests
+    Implements IDisposable
+
+    ' The signed-in state the tests set is put back after each, for the other test classes.
+    Private ReadOnly _saved As Object() = {_comodFiles.Access, _comodFiles.GarviDex, _comodFiles.Colours}
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _comodFiles.Access = CType(_saved(0), clAccess)
+        _comodFiles.GarviDex = CType(_saved(1), clGarviDexSettings)
+        _comodFiles.Colours = CType(_saved(2), clColours)
+    End Sub
+
+    <Fact>
+    Public Sub StaffList_OpensFromTheReportsMenuWithItsStepsOnDockingTabs()
+        SignIn()
+        Dim menu As New frmConsolidatedReports2
+        Dim report As New frmRGStaffList
+        Try
+            menu.LoadForm(report)
+            Pump()
+            ' Sites, then the criteria (the form's own page), then the report page last.
+            Dim tabs = report.C1TabControl
+            Assert.Equal(4, tabs.TabCount)
+            Assert.Equal("Step 0", tabs.TabPages(0).Name)
+            Assert.Equal("Site Selection", tabs.TabPages(0).Text)
+            Assert.True(tabs.TabPages(0).Contains(report.SRSites) AndAlso report.SRSites.Visible)
+            Assert.Equal("tpSelection", tabs.TabPages(1).Name)
+            Assert.Same(report.ReportTab, tabs.TabPages(3))
+            Assert.Equal(0, tabs.SelectedIndex)
+            ' The load hides the form while it restores it and puts it back in place when done.
+            Assert.True(report.Visible AndAlso report.Top >= 0)
+        Finally
+            report.Close()
+            menu.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReportGrid_ShowsTheReportDataAndSumsTheSelectedCells()
+        SignIn()
+        Dim menu As New frmConsolidatedReports2
+        Dim report As New HoursReport
+        Try
+            menu.LoadForm(report)
+            Pump()
+            ' The user clicks the last tab, the report's: the report is run and shown there.
+            report.C1TabControl.SelectedIndex = report.C1TabControl.TabCount - 1
+            Dim g = report.ReportGrid
+            Assert.Same(report.ReportTab, report.C1TabControl.SelectedTab)
+            Assert.Equal(4, g.Rows.Count - g.Rows.Fixed)
+            Assert.Equal("Ann", g(g.Rows.Fixed + 1, "Employee"))
+            Assert.Equal("N2", g.Cols("Hours").Format)
+            Assert.False(g.Cols("ID").Visible)
+            Assert.False(report.IsCustom)
+
+            ' The user selects the four hours: the panel under the grid counts, sums and averages them.
+            g.Select(g.Rows.Fixed, g.Cols("Hours").Index, g.Rows.Count - 1, g.Cols("Hours").Index)
+            Application.DoEvents()
+            Assert.Equal("4", Label(report, "lblcount"))
+            Assert.Equal("20", Label(report, "lblSum"))
+            Assert.Equal("5", Label(report, "lblavg"))
+            Assert.Equal("4", Label(report, "lblTotRows"))
+        Finally
+            report.Close()
+            menu.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Report_IsReadAgainOnlyAfterItsCriteriaChange()
+        SignIn()
+        Dim menu As New frmConsolidatedReports2
+        Dim report As New HoursReport
+        Try
+            menu.LoadForm(report)
+            Pump()
+            Dim tabs = report.C1TabControl
+            tabs.SelectedIndex = 1
+            Assert.Equal(1, report.Reads)
+
+            ' Back to the dates and on again, nothing changed: the report keeps what it read.
+            tabs.SelectedIndex = 0
+            tabs.SelectedIndex = 1
+            Assert.Equal(1, report.Reads)
+
+            ' The user moves the end date on: the report is read again.
+            tabs.SelectedIndex = 0
+            Dim picker = tabs.TabPages(0).Controls.Find("dtpEnd", True).OfType(Of DateTimePicker).Single
+            picker.Value = picker.Value.AddDays(7)
+            tabs.SelectedIndex = 1
+            Assert.Equal(2, report.Reads)
+        Finally
+            report.Close()
+            menu.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>A report as the frmRG* forms write one: its steps, and its data with the grid actions.</summary>
+    Private Class HoursReport
+        Inherits frmRGBaseReport
+
+        Public Overrides Sub LoadSteps()
+            Dim n As Integer = AddStep("Dates", "The period to report", 0, Nothing)
+            AddCollectorToStep(n, New frmRGDateRangeCollector(False), DockStyle.Fill)
+        End Sub
+
+        Public Reads As Integer
+
+        Public Overrides Function GetData() As DataTable
+            Reads += 1
+            Dim t As New DataTable
+            t.Columns.Add("Site")
+            t.Columns.Add("Employee")
+            t.Columns.Add("Hours", GetType(Decimal))
+            t.Columns.Add("ID")
+            t.Rows.Add("South", "Cole", 6D, "E3")
+            t.Rows.Add("North", "Ann", 7.5D, "E1")
+            t.Rows.Add("South", "Bea", 4.25D, "E2")
+            t.Rows.Add("North", "Dan", 2D, "E4")
+            ' The report forms set these Friend grid actions; this test assembly reaches them by reflection.
+            With CType(GetType(frmRGBaseReport).GetField("GridActions", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Me), clGRidActions)
+                .addColumn("ID", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).IsPrivate = True
+                .addColumn("Hours", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.Total, False, Nothing).ColumnFormat = "N2"
+            End With
+            Return t
+        End Function
+    End Class
+
+    ''' <summary>What signing in leaves for the reports: the user's access, settings and colours. No
+    ''' portal answers here (nothing listens on port 1), so a report's saved settings read none.</summary>
+    Private Shared Sub SignIn()
+        _comodFiles.Access = New clAccess
+        _comodFiles.GarviDex = New clGarviDexSettings With {.PortalURL = "http://127.0.0.1:1"}
+        modSportal.WhichSportalServer = "http://127.0.0.1:1"
+        _comodFiles.Colours = New clColours With {.Standard = New clColours.clsStandardColours}
+    End Sub
+
+    ''' <summary>The text of a label of the report form (its fields are Friend to the program).</summary>
+    Private Shared Function Label(report As frmRGBaseReport, name As String) As String
+        Return CType(GetType(frmRGBaseReport).GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(report), Label).Text
+    End Function
+
+    ''' <summary>Lets the form run its queued work (its load timer ticks after 100 ms).</summary>
+    Private Shared Sub Pump()
+        Dim until = Now.AddMilliseconds(400)
+        Do While Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+End Class
