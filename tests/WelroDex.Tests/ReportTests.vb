@@ -140,7 +140,7 @@ Public Class ReportTests
         _comodFiles.Access = New clAccess
         _comodFiles.GarviDex = New clGarviDexSettings With {.PortalURL = "http://127.0.0.1:1"}
         modSportal.WhichSportalServer = "http://127.0.0.1:1"
-        _comodFiles.Colours = New clColours With {.Standard = New clColours.clsStandardColours}
+        _comodFiles.Colours = New clColours
     End Sub
 
     ''' <summary>The text of a label of the report form (its fields are Friend to the program).</summary>

@@ -149,6 +149,16 @@ Namespace WelroDex
     End Set
   End Property
 
+  ''' <summary>Empty colour settings: the standard colours and no saved colours yet.</summary>
+  Public Sub New()
+    Standard = New clsStandardColours
+    DepartmentColours = New List(Of clDeptColour)
+    PayGroupColColours = New List(Of clGroupColour)
+    RoleColours = New List(Of clRoleColour)
+    OTColours = New List(Of clOTColour)
+    QualificationColours = New List(Of clQualificationColour)
+  End Sub
+
   Public Standard As clsStandardColours
   Public DepartmentColours As List(Of clDeptColour)
   Public PayGroupColColours As List(Of clGroupColour)
