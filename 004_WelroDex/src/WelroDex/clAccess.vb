@@ -67,11 +67,12 @@ Public Class clAccess
             mAPIPermissions = New List(Of APIPermission)
         End Sub
 
-        ''' <summary>A user with the given login name and password and no permissions yet.</summary>
+        ''' <summary>A user with the given login name and password, no permissions and no sites yet.</summary>
         Public Sub New(ByVal Username As String, ByVal Password As String)
             Me.New()
             Me.Username = Username
             Me.Password = Password
+            Me.AvailableSiteNames = New List(Of String)
         End Sub
         <Serializable()> _
         Public Class APIPermission

@@ -435,9 +435,9 @@ Namespace WelroDex
         Inherits Generic.List(Of clDepartment)
 
         ''' <summary>
-        ''' Returns the new item so the caller can fill the remaining fields. LinkedRoles,
-        ''' Image64bit, the GPS fields and MaxHours are left at their defaults, so LinkedRoles is
-        ''' Nothing. Duplicate names are not rejected.
+        ''' Returns the new item so the caller can fill the remaining fields. LinkedRoles (empty),
+        ''' Image64bit, the GPS fields and MaxHours are left at their defaults. Duplicate names are
+        ''' not rejected.
         ''' </summary>
         Public Overloads Function Add(ByVal Name As String, ByVal MYOBJob As String, ByVal ParallelMYOBJob As String, ByVal Ratio As Integer) As clDepartment
 
@@ -532,7 +532,7 @@ Namespace WelroDex
         Public MYOBJob As String
         Public ParallelMYOBJob As String
         Public Ratio As Integer
-        Public LinkedRoles As List(Of String)
+        Public LinkedRoles As New List(Of String)
 
         Public Image64bit As String
         Public GPSx As String

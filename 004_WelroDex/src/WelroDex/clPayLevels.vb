@@ -55,6 +55,7 @@ Namespace WelroDex
         ''' read back for that age.
         ''' </summary>
         Public Sub SetBaseHourlyRateAtAge(ByVal Age As Integer, ByVal IsAgeBased As Boolean, ByVal Mapping As String, ByVal Value As Single)
+            If rawAgeBasedHourlyRates Is Nothing Then rawAgeBasedHourlyRates = New Single(7) {}
             If rawAltBaseHourlyRates Is Nothing Then
                 rawAltBaseHourlyRates = New Single(7) {}
             End If
