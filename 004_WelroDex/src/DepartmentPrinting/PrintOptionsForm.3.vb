@@ -124,7 +124,7 @@ Partial Friend Class PrintOptionsForm
     ''' Margins are read again for every page, so values saved in the margin window apply to the
     ''' next preview or print without rebuilding the print job.
     ''' </summary>
-    Public Sub HandlePrintPage(sender As Object, e As PrintPageEventArgs)
+    Public Sub HandlePrintPage(sender As Object, e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim margins As _comodMain.clMargins
 
         margins = New _comodMain.clMargins()

@@ -236,6 +236,19 @@ Partial Friend Class RosterPrintForm
     End Sub
 
 
+    ''' <summary>
+    ''' Draws the next page of the print data on the print document, which the preview and print
+    ''' buttons hand on. Margins are the location's, read for every page as the other print forms do.
+    ''' </summary>
+    Private Sub OnPrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        Dim margins As New _comodMain.clMargins
+        margins.Left = CSng(_comodFiles.LocOpts.Printing.LeftMargin * 39.37)
+        margins.Top = CSng(_comodFiles.LocOpts.Printing.TopMargin * 39.37)
+        margins.Right = CSng(_comodFiles.LocOpts.Printing.RightMargin * 39.37)
+        margins.Bottom = CSng(_comodFiles.LocOpts.Printing.BottomMargin * 39.37)
+        _rosterPrinter.PrintPage(e, App.RosterHelpers.HeaderTitle, App.RosterHelpers.HeaderSubtitle, margins, _landscape, False, False, chkPrintColours.Checked, 0)
+    End Sub
+
     Private Sub OnPrintClick(ByVal sender As Object, ByVal e As EventArgs)
 
         Me._currentPage = 0

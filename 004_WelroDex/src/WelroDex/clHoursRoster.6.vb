@@ -9,6 +9,14 @@ Partial Public Class clHoursRoster
         Public Days() As clDay
         Public IsFullTimer As Boolean
 
+        ''' <summary>A row holds the fortnight's 14 days, each closed until filled.</summary>
+        Public Sub New()
+            Days = New clDay(13) {}
+            For i As Integer = 0 To 13
+                Days(i) = New clDay
+            Next
+        End Sub
+
         ''' <summary>
         ''' Scans the fortnight's 14 days in order and takes the department of the first split on
         ''' the first day that has one. Days must hold at least 14 entries. Returns "" when no day

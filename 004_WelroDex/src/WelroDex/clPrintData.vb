@@ -584,6 +584,14 @@ Namespace WelroDex
 
         Public QuarterColours() As Color
 
+        ''' <summary>A new cell holds an empty header, body and footer in the data rows' default font;
+        ''' the printer reads all three of every cell.</summary>
+        Public Sub New()
+            Header = New clTextInfo("Tahoma", "", modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
+            Body = New clTextInfo("Tahoma", "", modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
+            Footer = New clTextInfo("Tahoma", "", modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
+        End Sub
+
         Public ReadOnly Property LeftBorderWidth() As Integer
             Get
                 Dim BorderWidth As Integer

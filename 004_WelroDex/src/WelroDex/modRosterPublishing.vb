@@ -282,17 +282,17 @@ Public Module modRosterPublishing
     End Function
 
     ''' <summary>
-    ''' Makes a new Core from the private BASESession and OBJSession fields, read by reflection. If
-    ''' either field is renamed, GetField returns Nothing and GetValue throws. The callers keep the
+    ''' Makes a new Core from the API key and secret it holds (its private msAPIKey and msAPISecret
+    ''' fields), read by reflection. The callers keep the
     ''' result as a backup to put back into BridaToAPIv2_0 after a remote call.
     ''' </summary>
     Public Function CloneWLOBJ(Item As ObsaTo.Core) As ObsaTo.Core
         Dim BASEString As String
         Dim OBJString As String
-        BASEString = GetType(ObsaTo.Core).GetField("BASESession", _
+        BASEString = GetType(ObsaTo.Core).GetField("msAPIKey", _
             BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Item)
 
-        OBJString = GetType(ObsaTo.Core).GetField("OBJSession", _
+        OBJString = GetType(ObsaTo.Core).GetField("msAPISecret", _
             BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Item)
 
         CloneWLOBJ = New ObsaTo.Core(BASEString, OBJString, 1, Cloud.Session.modSession.DisableChangesToDataOnServer, "")
