@@ -141,7 +141,7 @@ Public Class Server
             params(p.Key) = p.Value
         Next
         Dim endpoint As String = Uri.UnescapeDataString(pathPart.Substring(pathPart.LastIndexOf("/"c) + 1))
-        Dim isRaw As Boolean = req.HttpMethod = "POST" AndAlso endpoint = "HRStorageServer"
+        Dim isRaw As Boolean = req.HttpMethod = "POST" AndAlso (endpoint = "HRStorageServer" OrElse endpoint = "Email")
         If req.HttpMethod = "POST" AndAlso Not isRaw AndAlso body.Length > 0 Then
             For Each qp As Core.QueryParameter In Core.JSONDeserialise(Of Core.Query)(Encoding.UTF8.GetString(body)).Parameters
                 params(qp.Name) = qp.Value
@@ -165,6 +165,12 @@ Public Class Server
                 Return Json("{Version:{Major:" & CInt(v(0)) & ",Minor:" & CInt(v(1)) & ",Build:" & CInt(v(2)) & ",Revision:" & CInt(v(3)) & "},DLLs:[]}")
             Case "HRStorage", "HRStorageServer"
                 Return Documents(req, endpoint, client, params, body)
+            Case "Email"
+                ' Core posts the message as XmlSerializer output; it is kept as sent, as the next record.
+                Dim msg As Core.EmailMessage = CType(New Xml.Serialization.XmlSerializer(GetType(Core.EmailMessage)).Deserialize(New MemoryStream(body)), Core.EmailMessage)
+                Dim id As Long = mStore.NextId(client, "Email")
+                mStore.Write(client, "Email", CStr(id), JObject.Parse(Newtonsoft.Json.JsonConvert.SerializeObject(msg)))
+                Return Json("{MongoId:NumberLong(" & id & "),Warnings:[]}")
         End Select
         Return Generic(req.HttpMethod, endpoint, client, params, who)
     End Function
@@ -310,6 +316,8 @@ Public Class Server
         {"LocHols", "PubHols"}, {"GarviDex", "GarviDexSettings"}}
     ' Endpoints that are collections of records, written as a whole through their list class.
     Private Shared ReadOnly ListTypes As New Dictionary(Of String, String) From {{"Staff", "StaffList"}}
+    ' Endpoints whose documents are stored by Name and listed as Core's RosterList (of RosterDetail).
+    Private Shared ReadOnly NamedLists As String() = {"Templates"}
     ' Endpoints whose reads Core takes as a ResultList.
     Private Shared ReadOnly ResultLists As String() = {"PayGroups", "CustomisedAwards"}
 
@@ -437,6 +445,20 @@ Public Class Server
                 Return Json(MongoJson.Write(View(Endpoint, rec, True)))
             End If
             If key <> "" Then Return Json(MongoJson.Write(If(mStore.Read(Client, coll, key), New JObject)))
+            If NamedLists.Contains(Endpoint) Then
+                ' The list read: one RosterDetail a stored document, named by its key, with the
+                ' document's own fields that RosterDetail holds.
+                Dim items As New JArray
+                For Each k As String In mStore.Keys(Client, coll).Where(Function(x) x.StartsWith("Name="))
+                    Dim item As New JObject
+                    For Each p As JProperty In mStore.Read(Client, coll, k).Properties
+                        If GetType(Core.RosterDetail).GetField(p.Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) IsNot Nothing Then item(p.Name) = p.Value
+                    Next
+                    item("msTemplateName") = k.Substring(5)
+                    items.Add(item)
+                Next
+                Return Json(MongoJson.Write(New JObject From {{"mItems", items}}))
+            End If
             Dim whole As JObject = ReadWhole(Client, coll, Endpoint, Who)
             If ResultLists.Contains(Endpoint) Then
                 ' These endpoints answer a ResultList, with at least one item.

@@ -11,31 +11,12 @@ Public Class RosterTests
     Implements IDisposable
 
     Private Shared ReadOnly Monday As New Date(2025, 3, 3)
-    Private Const All As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
 
     Private ReadOnly mCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Threading.Thread.CurrentThread.CurrentCulture = mCulture
     End Sub
-
-    Private Shared Function Run(typeName As String, name As String, ParamArray args As Object()) As Object
-        Return GetType(clStaff).Assembly.GetType(typeName, True).InvokeMember(name, All Or BindingFlags.InvokeMethod, Nothing, Nothing, args)
-    End Function
-
-    Private Shared Function Member(o As Object, name As String, ParamArray args As Object()) As Object
-        Dim t = o.GetType
-        Do While t IsNot Nothing
-            Dim f = t.GetField(name, All Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            Dim p = t.GetProperty(name, All Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(o)
-            Dim m = t.GetMethod(name, All Or BindingFlags.DeclaredOnly)
-            If m IsNot Nothing Then Return m.Invoke(o, If(m.GetParameters.Length = 2 AndAlso args.Length = 0, {o, EventArgs.Empty}, args))
-            t = t.BaseType
-        Loop
-        Throw New MissingMemberException(o.GetType.Name, name)
-    End Function
 
     Private Shared Function Make(typeName As String, ParamArray args As Object()) As Object
         Return Activator.CreateInstance(GetType(clStaff).Assembly.GetType(typeName, True), All, Nothing, args, Nothing)

@@ -9,7 +9,6 @@ Imports WelroDex
 ''' </summary>
 Public Class SettingsTests
 
-    Private Const All As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
     Private Const Cafe = "harbourcafe"
 
     ''' <summary>A user logged in at the cafe whose desktop rights there are the given ones.</summary>

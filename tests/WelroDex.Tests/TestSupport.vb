@@ -1,7 +1,29 @@
+Imports System.Reflection
 Imports ObsaTo
+Imports WelroDex
 
 ''' <summary>What several test classes share.</summary>
 Module TestSupport
+
+    Friend Const All As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
+
+    Friend Function Run(typeName As String, name As String, ParamArray args As Object()) As Object
+        Return GetType(clStaff).Assembly.GetType(typeName, True).InvokeMember(name, All Or BindingFlags.InvokeMethod, Nothing, Nothing, args)
+    End Function
+
+    Friend Function Member(o As Object, name As String, ParamArray args As Object()) As Object
+        Dim t = o.GetType
+        Do While t IsNot Nothing
+            Dim f = t.GetField(name, All Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(o)
+            Dim p = t.GetProperty(name, All Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            Dim m = t.GetMethod(name, All Or BindingFlags.DeclaredOnly)
+            If m IsNot Nothing Then Return m.Invoke(o, If(m.GetParameters.Length = 2 AndAlso args.Length = 0, {o, EventArgs.Empty}, args))
+            t = t.BaseType
+        Loop
+        Throw New MissingMemberException(o.GetType.Name, name)
+    End Function
 
     ''' <summary>Runs body against the vendor API stand-in (stubs/ApiServer) on a free port with empty data, signed in as the cafe's key.</summary>
     Friend Sub WithApi(body As Action(Of Core))

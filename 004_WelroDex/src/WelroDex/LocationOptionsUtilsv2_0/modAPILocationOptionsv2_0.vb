@@ -283,6 +283,7 @@ Public Module modAPILocationOptionsv2_0
         ' Each API ExternalDevice becomes a new ExternalFaceScanner in the same order, with Use
         ' mapped to Enabled. A device count of 0 gives an end index of -1, so the loop adds
         ' nothing.
+        NewLocOpts.Time.ExternalDeviceList = New List(Of clLocOpts.ExternalFaceScanner)
         ExternalDeviceCount = newTime.ExternalDevices.Count - 1
         For i = 0 To ExternalDeviceCount Step 1
             newExternalDevice = newTime.ExternalDevices.Item(i)
@@ -302,6 +303,7 @@ Public Module modAPILocationOptionsv2_0
         ' Emails.Sent maps a staff code to the date an e-mail was sent, and each pair becomes one
         ' EmailSent entry. Keys are read by position, so lstEmailSent follows the order of the
         ' keys.
+        NewLocOpts.Time.lstEmailSent = New List(Of clLocOpts.EmailSent)
         EmailsCount = newTime.Emails.Sent.Count - 1
         For EmailsI = 0 To EmailsCount Step 1
             tmpEmailKey = newTime.Emails.Sent.Keys(EmailsI)

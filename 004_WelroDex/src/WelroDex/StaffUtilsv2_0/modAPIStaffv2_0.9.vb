@@ -117,7 +117,7 @@ Partial Public Module modAPIStaffv2_0
         Public SiteCodeFilter As String
         Public StaffCodeFilter As String
         Public StaffListResult As StaffList
-        Public LocalRefresh As LocalCopyRefresh
+        Public LocalRefresh As New LocalCopyRefresh(False)
         Public ErrorText As String
         Public RemovedCodes As List(Of String)
         Public Succeeded As Boolean

@@ -21,7 +21,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
                 .Server.Set = GlobalPOSSettings.UsingPOSInterface
                 .Server.Value = GlobalPOSSettings.POSInterfaceSettings.ServerName
                 .StoreCode = GlobalPOSSettings.POSInterfaceSettings.StoreCode
-                .StoreID.Set = GlobalPOSSettings.POSInterfaceSettings.storeID
+                .StoreID.Set = GlobalPOSSettings.POSInterfaceSettings.UsingAPI
                 .StoreID.Value = GlobalPOSSettings.POSInterfaceSettings.storeID
                 .Type = GlobalPOSSettings.POSInterfaceSettings.PosInterfaceType
 

@@ -1,0 +1,135 @@
+Imports System.Reflection
+Imports ObsaTo
+Imports WelroDex
+
+''' <summary>
+''' Staff order (job 9), batch mobile clock-in (19), POS settings (42), message centre e-mail (37),
+''' template list (7) and the location options the create wizard (6) saves, through the program's
+''' own modules (Friend ones by reflection), against the vendor API stand-in where they use it.
+''' </summary>
+Public Class SalesMessagesTests
+
+    Private Const Site = "harbourcafe"
+
+    ''' <summary>Job 9: the staff order lists saved codes first, then active staff not saved; a moved member gives the new order on Done.</summary>
+    <Fact>
+    Public Sub StaffOrderStartsFromTheSavedOrderAndReturnsTheMovedOne()
+        _comodFiles.LocOpts = New clLocOpts
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.StaffAPI = New Core.StaffList
+        Dim staff As New clStaff
+        For Each c In {"1", "2", "3", "4"}
+            staff.Add(New clStaff.Entry With {.Code = c, .FirstName = "N" & c, .Surname = "S", .TermDateSet = c = "3", .TermDate = Today.AddDays(-3)})
+        Next
+        GetType(clStaff).Assembly.GetType("App.RosterHelpers").GetField("CurrentStaff").SetValue(Nothing, staff)
+        Using f As New frmNewLookSortStaffMemberOrder(New List(Of String) From {"4", "1"})
+            Member(f, "frmNewLookSortStaffMemberOrder_Load")
+            Dim lv = CType(Member(f, "nlvStaffs"), ListView)
+            Assert.Equal({"4", "1", "2"}, lv.Items.Cast(Of ListViewItem).Select(Function(i) CStr(i.Tag)))
+            Assert.NotEqual(IntPtr.Zero, lv.Handle) ' a list without its window has no selection
+            lv.Items(0).Selected = True
+            Member(f, "nbtDown_Click")
+            Member(f, "nbtDone_Click")
+            Assert.Equal({"1", "4", "2"}, f.retRosterStaffCodeOrder)
+        End Using
+    End Sub
+
+    ''' <summary>Job 19: enabling one member for the mobile clock (as the batch form does) is saved to the vendor API for that member only.</summary>
+    <Fact>
+    Public Sub BatchMobileClockEnableIsSavedForTheTickedMemberOnly()
+        WithApi(Sub(api)
+                    Const S = "WelroDex.StaffUtilsv2_0.modAPIStaffv2_0"
+                    Dim list As New Core.StaffList
+                    For Each c In {"1", "2"}
+                        list.Items.Add(New Core.StaffListItem With {.Email = c & "@harbour.test"})
+                    Next
+                    Dim w As Object() = {api, Site, New Core.StaffList, list, ""}
+                    Assert.True(CBool(Run(S, "Write", w)), CStr(w(4)))
+                    Dim orig As Core.StaffList = Nothing, current As Core.StaffList = Nothing, err = ""
+                    Assert.True(api.GetStaff(Site, orig, current, err), err)
+                    _comodFiles.StaffAPI = current
+                    Dim code = current.Items.Cast(Of Core.StaffListItem).Single(Function(i) i.Email = "2@harbour.test").Code
+                    Const H = "RosterRules2.StaffRosterHelpers"
+                    Run(H, "SetAllowMobileClock", code, True)
+                    Run(H, "SetMobileClockUsername", code, "2@harbour.test")
+                    w = {api, Site, orig, current, ""}
+                    Assert.True(CBool(Run(S, "Write", w)), CStr(w(4)))
+                    Assert.True(api.GetStaff(Site, orig, current, err), err)
+                    Dim byMail = orig.Items.Cast(Of Core.StaffListItem).ToDictionary(Function(i) i.Email)
+                    Assert.True(byMail("2@harbour.test").AllowMobileClock)
+                    Assert.Equal("2@harbour.test", byMail("2@harbour.test").MobileClockUsername)
+                    Assert.False(byMail("1@harbour.test").AllowMobileClock)
+                End Sub)
+    End Sub
+
+    ''' <summary>Job 42: the POS settings the sales settings form saves reach the vendor API and come back with the API switch, venue and unit links.</summary>
+    <Fact>
+    Public Sub PosSettingsAreSavedToTheApiAndReadBack()
+        WithApi(Sub(api)
+                    Const U = "WelroDex.UserSettingsUtilsv2_0.modAPIUserSettingsv2_0"
+                    Dim g As New clGlobalSettings With {.UsingPOSInterface = True}
+                    With g.POSInterfaceSettings
+                        .PosInterfaceType = modEnums.enmSalesType.HANDL
+                        .UsingAPI = True
+                        .StoreID = "venue-9"
+                        .PosUnitDepartmentMapping.AddUnitToDept_Or_CC("Kitchen", "U7")
+                    End With
+                    Dim changed As New Core.UserSettings
+                    Run(U, "ConvertFromclGlobalPOSSettings", changed, g)
+                    Dim w As Object() = {api, Site, New Core.UserSettings, changed, ""}
+                    Assert.True(CBool(Run(U, "Write", w)), CStr(w(4)))
+                    Dim r As Object() = {api, Site, Nothing, Nothing, ""}
+                    Assert.True(CBool(Run(U, "Read", r)), CStr(r(4)))
+                    Dim back = CType(Run(U, "ConvertToclGlobalSettingsForPrinting", r(2), New Core.Mappings, False), clGlobalSettings).POSInterfaceSettings
+                    Assert.True(back.UsingAPI)
+                    Assert.Equal("venue-9", back.StoreID)
+                    Assert.Equal(modEnums.enmSalesType.HANDL, back.PosInterfaceType)
+                    Assert.Equal({"U7"}, back.PosUnitDepartmentMapping.PosUnitsFor("Kitchen"))
+                End Sub)
+    End Sub
+
+    ''' <summary>Job 6: options read where none were saved yet convert back for saving, and e-mails sent survive the round trip.</summary>
+    <Fact>
+    Public Sub LocationOptionsConvertBothWaysFromEmptyAndWithSentEmails()
+        Const L = "WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0"
+        Dim login As Core.LoginSettings = Nothing
+        Dim old = CType(Run(L, "ConvertToOldLocOptsFormat", New Core.LocationOptions, Nothing), clLocOpts)
+        Assert.Equal(0, CType(Run(L, "ConvertToNewLocOptsFormat", old, login), Core.LocationOptions).Time.Emails.Sent.Count)
+        Dim opts As New Core.LocationOptions
+        opts.Time.Emails.Sent("7") = New Date(2025, 3, 3)
+        old = CType(Run(L, "ConvertToOldLocOptsFormat", opts, Nothing), clLocOpts)
+        Assert.Equal(New Date(2025, 3, 3), CType(Run(L, "ConvertToNewLocOptsFormat", old, login), Core.LocationOptions).Time.Emails.Sent("7"))
+    End Sub
+
+    ''' <summary>Job 7: the template list read from the vendor API names each template saved there.</summary>
+    <Fact>
+    Public Sub SavedTemplatesAreListedByName()
+        WithApi(Sub(api)
+                    Const T = "WelroDex.RosterUtilsv2_0._Template.modAPITemplate"
+                    Dim monday As New Date(2025, 3, 3)
+                    For Each name In {"Summer", "Winter"}
+                        Dim w As Object() = {api, New Core.GarviDexSettings, New Core.UserSettings, New Core.StaffList, New Core.PayGroups, "", Site, name, Nothing, New Core.Roster(monday, monday.AddDays(6)), ""}
+                        Assert.True(CBool(Run(T, "Write", w)), CStr(w(10)))
+                    Next
+                    _comodMain.BridaToAPIv2_0 = api
+                    Dim r As Object() = {Nothing, Site, Nothing, False}
+                    Assert.True(CBool(Run(T, "List", r)))
+                    Dim list = CType(r(2), Core.RosterList)
+                    Assert.Equal({"Summer", "Winter"}, Enumerable.Range(0, list.Count).Select(Function(i) list(i).TemplateName))
+                End Sub)
+    End Sub
+
+    ''' <summary>Job 37: the message centre's blind-copied message (to the sender, staff in BCC) and a per-person one are sent through the vendor API.</summary>
+    <Fact>
+    Public Sub MessageCentreEmailsAreSentThroughTheApi()
+        WithApi(Sub(api)
+                    Dim toAll As New Core.EmailMessage("office@harbour.test", "office@harbour.test", "Rosters", "Out now", "", "", "", False)
+                    toAll.BCC.AddRange({"1@harbour.test", "2@harbour.test"})
+                    Dim mails As New List(Of Core.EmailMessage) From {toAll, New Core.EmailMessage("office@harbour.test", "3@harbour.test", "Rosters", "Out now", "", "", "", False)}
+                    Dim err = ""
+                    Assert.True(EmailUtilsv2_0.modAPIEmailsv2_0.Send(api, Site, mails, err, 0L), err)
+                    Assert.Equal("", err)
+                End Sub)
+    End Sub
+
+End Class
