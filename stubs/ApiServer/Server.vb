@@ -308,7 +308,7 @@ Public Class Server
     Private Shared ReadOnly RecordParams As String() = {"Id", "LocationId"}
     Private Shared ReadOnly KeyParams As String() = {"StartDate", "Name", "Week", "Area", "Payrun", "Type"}
     Private Shared ReadOnly Modifiers As String() = {"client", "AuditDesc", "Refresh", "ShiftsOnly", "PayrollOnly", "TwoDatesOnly",
-        "IncludeStates", "NET45", "Get_Audit", "GetFirstAvailable", "Fields", "UserType", "EndDate", "Copy", "Create", "Software", "CheckDLLs", "Sites"}
+        "IncludeStates", "NET45", "Get_Audit", "GetFirstAvailable", "Fields", "UserType", "EndDate", "Copy", "Create", "Software", "CheckDLLs", "Sites", "StaffDetail", "HRDetail"}
     ' Core classes of endpoints whose name is not the class name (for the ids of new list items).
     Private Shared ReadOnly RootTypes As New Dictionary(Of String, String) From {
         {"LocOpts", "LocationOptions"}, {"Staff", "StaffListItem"}, {"Rosters", "Roster"}, {"Templates", "Roster"},

@@ -56,6 +56,15 @@ Public Class frmNewLookUserLoginAdd
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        ' As in frmNewLookAddSite: the base form's handlers and Initialise follow each control to its restyled one.
+        AppSettings.ControlHelpers.ReplaceControl(btnOK, nbtDone)
+        AppSettings.ControlHelpers.ReplaceControl(btnCancel, nbtCancel)
+        AppSettings.ControlHelpers.ReplaceControl(txtDisplay, ntbDisplay)
+        AppSettings.ControlHelpers.ReplaceControl(txtEmail, ntbEmail)
+        AppSettings.ControlHelpers.ReplaceControl(txtPassword, ntbPassword)
+        AppSettings.ControlHelpers.ReplaceControl(lblPassword, nlbPassword)
+        AppSettings.ControlHelpers.ReplaceControl(lblAtBridaTo, nllAtBridaTo)
+
         Initialise(ForSysEngineer, ForEdit, EditDisplayName, EditEmailAddress)
     End Sub
 End Class

@@ -119,7 +119,7 @@ Partial Public Module modAPIStaffv2_0
         Public StaffListResult As StaffList
         Public LocalRefresh As New LocalCopyRefresh(False)
         Public ErrorText As String
-        Public RemovedCodes As List(Of String)
+        Public RemovedCodes As New List(Of String)
         Public Succeeded As Boolean
         Public CoreSession As Core
     End Class

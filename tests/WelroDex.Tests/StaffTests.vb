@@ -1,0 +1,120 @@
+Imports ObsaTo
+Imports WelroDex
+Imports WelroDex.StaffUtilsv2_0
+
+''' <summary>
+''' Staff list and edit (29) and staff locations (32) through the modules and forms that load and save
+''' them, against the vendor API stand-in.
+''' </summary>
+Public Class StaffTests
+    Implements IDisposable
+
+    Private Const Cafe = "harbourcafe"
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _comodMain.BridaToAPIv2_0 = Nothing
+    End Sub
+
+    ''' <summary>Globals the staff modules read, as the program's start leaves them, with the site's departments Bar and Kitchen.</summary>
+    Private Shared Sub Settings(api As Core)
+        _comodMain.BridaToAPIv2_0 = api
+        Cloud.Session.modSession.Username = Cafe
+        _comodFiles.Access = New clAccess
+        _comodFiles.AppCredentials = New clLocation With {.LocationName = "Back office"}
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.GarviDex.Departments.Add("Bar", "B1", "", 1)
+        _comodFiles.GarviDex.Departments.Add("Kitchen", "K1", "", 2)
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        _comodFiles.Depts = New clDepartments
+        _comodFiles.UserSettings = New Core.UserSettings
+    End Sub
+
+    ''' <summary>A new member as the staff editor saves one (frmStaffEdit_API's SaveStaff: the single-member write, with notes).</summary>
+    Private Shared Function AddMember(first As String, surname As String, notes As String, ParamArray sites As String()) As Boolean
+        Dim m As New Core.StaffListItem With {.FirstName = first, .Surname = surname}
+        For Each s In sites
+            m.Sites.Add(s)
+            m.SiteInfo(s).Departments.Add("Bar")
+        Next
+        Return modAPIStaffv2_0.Write(Nothing, Cafe, False, New Core.StaffListItem, m, True, New Core.StaffDetailListItem, New Core.StaffDetailListItem, "", notes, True)
+    End Function
+
+    ' ---- one test a job ----
+
+    ''' <summary>Job 29: a member added in the staff editor is listed by the staff list's read, opens in the editor with the notes, and an edit there is saved.</summary>
+    <Fact>
+    Public Sub MemberAddedInTheEditorIsListedAndEditedAgain()
+        WithApi(Sub(api)
+                    Settings(api)
+                    Assert.True(AddMember("Ann", "Lee", "Keys holder", Cafe))
+                    Dim active As Core.StaffList = Nothing, all As Core.StaffList = Nothing
+                    _comodSerialise.ReadStaffAPI2_0(Nothing, Cafe, Cafe, active, all, False)
+                    Assert.Equal(1, all.Items.Count)
+                    Dim listed = all.Items(0)
+                    Assert.Equal({"Ann", "Lee"}, {listed.FirstName, listed.Surname})
+                    Assert.Equal("Lee", _comodFiles.StaffAPI.Items(0).Surname)
+
+                    ' As the list opens the editor on a row (OpenStaffEditor) for a user without payroll or HR rights, and the editor saves.
+                    Dim orig As New Core.StaffListItem, edit As New Core.StaffListItem, dOrig As New Core.StaffDetailListItem, dEdit As New Core.StaffDetailListItem
+                    Dim notesOrig = "", notes = ""
+                    Assert.True(modAPIStaffv2_0.Read(Nothing, Cafe, CLng(listed.Code), orig, edit, False, dOrig, dEdit, notesOrig, notes, False))
+                    Assert.Equal("Keys holder", notes)
+                    edit.Surname = "Lee-Smith"
+                    Assert.True(modAPIStaffv2_0.Write(Nothing, Cafe, True, orig, edit, False, dOrig, dEdit, notesOrig, notes, True))
+                    _comodSerialise.ReadStaffAPI2_0(Nothing, Cafe, Cafe, active, all, False)
+                    Assert.Equal("Lee-Smith", all.Items(0).Surname)
+                End Sub)
+    End Sub
+
+    ''' <summary>Job 32: clock locations ticked for a member in the staff locations dialog, and the dialog's location abbreviations, are saved and read back through the reads and writes the dialog makes (with the dialog's form they stop on hidden text).</summary>
+    <Fact>
+    Public Sub StaffLocationsAndAbbreviationsAreSavedAndReadBack()
+        WithApi(Sub(api)
+                    Settings(api)
+                    _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = Cafe})
+                    Assert.True(AddMember("Ann", "Lee", "", Cafe))
+                    Dim orig As Core.StaffList = Nothing, change As Core.StaffList = Nothing
+                    Assert.True(_comodSerialise.ReadStaff(Nothing, False, False, Cafe, Nothing, orig, change, False, False, False, False, True, False, True, Nothing, False))
+                    Dim locs As New Core.APIUnorderedUniqueList(Of String)
+                    locs.Add("Back office")
+                    locs.Add("Kiosk")
+                    change.Items(0).SiteInfo(Cafe).LocNames = locs
+                    _comodSerialise.WriteStaffAPI2_0(Nothing, _comodFiles.GarviDex.Sites(0).SiteName, False, orig, change, False, False)
+
+                    Dim di As Core.UserSettings = Nothing
+                    Assert.True(UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Read(Nothing, Cafe, di, _comodFiles.UserSettings, True, False))
+                    _comodFiles.UserSettings.Clock.UseLocations = True
+                    _comodFiles.UserSettings.Clock.LocAbbrevs("Kiosk") = "K"
+                    Assert.True(UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Write(Nothing, Cafe, di, _comodFiles.UserSettings, True))
+
+                    Assert.True(_comodSerialise.ReadStaff(Nothing, False, False, Cafe, Nothing, orig, change, False, False, False, False, True, False, True, Nothing, False))
+                    Dim back = orig.Items(0).SiteInfo(Cafe).LocNames
+                    Assert.Equal({2, True, True}, {CObj(back.Count), back.Contains("Back office"), back.Contains("Kiosk")})
+                    Dim stored As Core.UserSettings = Nothing, edit As Core.UserSettings = Nothing, err = ""
+                    Assert.True(UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Read(api, Cafe, stored, edit, err), err)
+                    Assert.True(stored.Clock.UseLocations)
+                    Assert.Equal("K", stored.Clock.LocAbbrevs("Kiosk"))
+                End Sub)
+    End Sub
+
+    ' ---- rules ----
+
+    ''' <summary>The list read drops a department the site no longer has from the copy to change only, and a read for another store (cross-store) keeps only that store's staff.</summary>
+    <Fact>
+    Public Sub StaffReadDropsRetiredDepartmentsAndFiltersByStore()
+        WithApi(Sub(api)
+                    Settings(api)
+                    Assert.True(AddMember("Ann", "Lee", "", Cafe))
+                    Assert.True(AddMember("Bob", "Ray", "", Cafe, "harbourbar"))
+                    _comodFiles.GarviDex.Departments.RemoveAt(0)
+                    Dim active As Core.StaffList = Nothing, all As Core.StaffList = Nothing
+                    _comodSerialise.ReadStaffAPI2_0(Nothing, Cafe, "harbourbar", active, all, False)
+                    Assert.Equal({1, 1}, {all.Items.Count, active.Items.Count})
+                    Assert.Equal("Bob", all.Items(0).FirstName)
+                    Dim kept = active.Items(0).SiteInfo(Cafe).Departments
+                    Assert.Equal({1, "Bar"}, {CObj(kept.Count), kept(0)})
+                    Assert.Equal(0, all.Items(0).SiteInfo(Cafe).Departments.Count)
+                End Sub)
+    End Sub
+
+End Class
