@@ -14,7 +14,8 @@ Public Class LoginSiteTests
 
     ''' <summary>Runs body, then puts the location settings files that WriteLocationSettings/ReadTheXML write in the user's folder back as they were.</summary>
     Private Shared Sub KeepingSettings(body As Action)
-        Dim files = {IO.Path.Combine(Config, _comodFiles.sLocationFile), IO.Path.Combine(Config, _comodFiles.sLocationFile) & ".TMP", IO.Path.Combine(Config, _comodFiles.sLocationFile) & ".tmp", Config & _comodFiles.sLocationFile}
+        Dim settings = IO.Path.Combine(Config, _comodFiles.sLocationFile)
+        Dim files = {settings, settings & ".TMP", settings & ".tmp", Config & _comodFiles.sLocationFile}
         Dim saved = files.Select(Function(f) If(IO.File.Exists(f), IO.File.ReadAllBytes(f), Nothing)).ToList
         Try
             body()
