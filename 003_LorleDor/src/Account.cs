@@ -84,7 +84,7 @@ namespace LorleDor
         [Category("Contact Details"),
         Description("Account contact's email address"),
         DisplayName("Contact Email"),
-        XmlIgnore()]
+        XmlAttribute()]
         public string ContactEmail
         {
             get { return _contactEmail; }
@@ -94,7 +94,7 @@ namespace LorleDor
         [Category("Contact Details"),
         Description("Account contact's mobile phone number."),
         DisplayName("Contact Mobile Phone"),
-        XmlIgnore()]
+        XmlAttribute()]
         public string ContactPhone
         {
             get { return _contactPhone; }
@@ -104,7 +104,7 @@ namespace LorleDor
         [Category("Contact Details"),
         Description("Account contact's landline phone number"),
         DisplayName("Contact Landline Phone"),
-        XmlIgnore()]
+        XmlAttribute()]
         public string ContactLandLine
         {
             get { return _contactLandLine; }
@@ -115,7 +115,7 @@ namespace LorleDor
         ParenthesizePropertyName(true),
         Description("Account contact's First name"),
         DisplayName("Contact First Name"),
-        XmlIgnore()]
+        XmlAttribute()]
         public string ContactFirstName
         {
             get { return _contactFirstName; }
@@ -126,7 +126,7 @@ namespace LorleDor
         ParenthesizePropertyName(true),
         Description("Account contact's Last name"),
         DisplayName("Contact Last Name"),
-        XmlIgnore()]
+        XmlAttribute()]
         public string ContactLastName
         {
             get { return _contactLastName; }
