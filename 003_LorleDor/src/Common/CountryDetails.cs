@@ -158,10 +158,10 @@ namespace LorleDor.Common
                     ph = string.Format("+{0}", ph);
                 }
                 // otherwise place country code in front of the actual number
-                else
+                else if (!ph.StartsWith("+"))
                 {
-                    // Any other number gets "+" and the prefix in front; this also runs for a '+'
-                    // number from another country, which then ends up with two codes.
+                    // Any other number without a '+' gets "+" and the prefix in front; a '+'
+                    // number from another country is left as it is.
                     ph = string.Format("+{0}{1}", Prefix, ph);
                 }
             }
