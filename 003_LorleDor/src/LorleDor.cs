@@ -130,13 +130,13 @@ namespace LorleDor
                 get
                 {
                     // An indefinite recurrence is given a duration equal to the seconds from now
-                    // until the same moment 100 years ahead.
+                    // until the same moment 100 years ahead, limited to the largest int value.
                     if (this._recurIndefinitely)
                     {
                         DateTime duration = DateTime.Now;
                         duration = duration.AddYears(100);
                                                 
-                        return (int)duration.Subtract(System.DateTime.Now).TotalSeconds;
+                        return (int)Math.Min(duration.Subtract(System.DateTime.Now).TotalSeconds, int.MaxValue);
                     }
                     else
                     {
@@ -933,10 +933,10 @@ namespace LorleDor.Voice
 
         internal override string PostString()
         {
-            // With no schedule or a one-off schedule the stored Delay is sent as it is, and
-            // FirstDelay is not consulted.
+            // With no schedule the stored Delay is sent as it is; a one-off schedule sends
+            // FirstDelay.
             if (Recurring == null || Recurring.Type == "OO")
-                return string.Format("{0} V{1} {2} 0 0 {3}", MessageID, PhoneNumber2, Delay, MessageText);
+                return string.Format("{0} V{1} {2} 0 0 {3}", MessageID, PhoneNumber2, Recurring == null ? Delay : Recurring.FirstDelay, MessageText);
             else
             {
                 // Overwrites the Delay property with the seconds until the first send, so building
