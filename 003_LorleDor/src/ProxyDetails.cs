@@ -139,7 +139,11 @@ namespace LorleDor
         public string Domain
         {
             get { return _domain; }
-            set { _domain = value; }
+            set
+            {
+                _domain = value;
+                _proxy = null; //clear the cached proxy so that it will be recreated next time
+            }
         }
         #endregion
         #region Public Functions
