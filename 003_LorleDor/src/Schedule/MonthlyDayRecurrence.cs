@@ -41,9 +41,9 @@ namespace LorleDor.Schedule
                 if(StartDate.DayOfWeek.ToString() != _day.ToString())
                 {
                     // Days forward to the target weekday. For example, a Wednesday (3) start with
-                    // a Monday (1) target gives (7-3+1)%7 = 4.
+                    // a Monday (1) target gives (7-3+1)%7 = 5.
                     int days = ((7-(int)this.StartDate.DayOfWeek) + (int)_day)%7;
-                    StartDate.AddDays(days);
+                    StartDate = StartDate.AddDays(days);
                 }
                 return base.FirstDelay;
             }
