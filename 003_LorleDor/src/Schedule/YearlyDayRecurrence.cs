@@ -55,9 +55,9 @@ namespace LorleDor.Schedule
                     // Gives the days forward from the start date to the chosen weekday. With start
                     // on Wednesday (3) and Monday (1): (7-3+1)%7 = 5.
                     int diff = ((7 - (int)this.StartDate.DayOfWeek) + (int)_day) % 7;
-                    // DateTime is immutable and AddDays returns a new value, so this line leaves
-                    // StartDate unchanged.
-                    this.StartDate.AddDays(diff);
+                    // DateTime is immutable and AddDays returns a new value, so the result is
+                    // assigned back to StartDate.
+                    this.StartDate = this.StartDate.AddDays(diff);
                 }
 
                 return base.FirstDelay;
