@@ -52,7 +52,7 @@ namespace LorleDor.SMS
         {
             int report = _deliveryReport ? 1 : 0;
             if (Recurring == null || Recurring.Type == "OO")
-                return string.Format("{0} {1} {2} {3} {4} {5}", MessageID, PhoneNumber2, Delay, (int)_validityPeriod, report, MessageText);
+                return string.Format("{0} {1} {2} {3} {4} {5}", MessageID, PhoneNumber2, Recurring == null ? Delay : Recurring.FirstDelay, (int)_validityPeriod, report, MessageText);
             Delay = Recurring.FirstDelay;
             Schedule.Recurrence r = (Schedule.Recurrence)Recurring;
             return string.Format("{0} {1} {2} {3} {4} {5} {6} {7} {8}", Recurring.Type, MessageID, PhoneNumber2, Delay, r.Duration, r.Param1, r.Param2, report, MessageText);
