@@ -40,7 +40,7 @@ namespace SmsGateway
     {
         public Account Account;
         public int Id;
-        public string Number, Kind, Text, Schedule;
+        public string Number, Kind, Text, Schedule, Delay, Duration;
         public DateTime Time;
     }
 
@@ -153,7 +153,7 @@ namespace SmsGateway
                 string[] f = line.Split(new[] { ' ' }, recurring ? 9 : 6);
                 int n = 0;
                 string schedule = recurring && f.Length > 6 ? f[n++] + " " + f[5] + " " + f[6] : null;
-                Sent sent = new Sent { Account = account, Schedule = schedule, Time = DateTime.Now };
+                Sent sent = new Sent { Account = account, Schedule = schedule, Time = DateTime.Now, Delay = f.Length > n + 2 ? f[n + 2] : "0", Duration = recurring && f.Length > 4 ? f[4] : null };
                 if (f.Length <= n + 1 || !int.TryParse(f[n], out sent.Id)) return Reply(9999, "Unrecognised message line: " + line);
                 string number = f[n + 1];
                 sent.Kind = number.StartsWith("V") ? "V" : number.StartsWith("M") ? "M" : "S";
@@ -176,7 +176,7 @@ namespace SmsGateway
             {
                 Sent sent = batch[i];
                 _sent.Add(sent);
-                Console.WriteLine("  sent {0} {1} to {2}{3}: {4}", sent.Kind, sent.Id, sent.Number, sent.Schedule == null ? "" : " (" + sent.Schedule + ")", sent.Text);
+                Console.WriteLine("  sent {0} {1} to {2}{3} after {4} s{5}: {6}", sent.Kind, sent.Id, sent.Number, sent.Schedule == null ? "" : " (" + sent.Schedule + ")", sent.Delay, sent.Duration == null ? "" : " for " + sent.Duration + " s", sent.Text);
                 if (reports[i])
                     account.Waiting.Add(new Waiting { Id = sent.Id, Status = sent.Schedule == null ? "D" : "P", Time = DateTime.Now });
             }

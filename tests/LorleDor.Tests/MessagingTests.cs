@@ -1,9 +1,13 @@
+using System;
+using System.IO;
 using System.Linq;
+using System.Text.RegularExpressions;
 using LorleDor.Common;
 using LorleDor.Events;
 using LorleDor.Exceptions;
 using LorleDor.Schedule;
 using LorleDor.SMS;
+using LorleDor.Voice;
 using Xunit;
 
 namespace LorleDor.Tests
@@ -153,7 +157,71 @@ namespace LorleDor.Tests
 
                 Assert.Equal(MessageDeliveryStatus.Scheduled, message.DeliveryStatus);
                 standIn.WaitForLog(l => l.Contains("(WW 10 2)"));
+                Assert.True(Seconds(standIn, " for (-?\\d+) s") > 0, "an indefinite recurrence is sent with a positive duration");
             }
+        }
+
+        [Theory]
+        [InlineData("voice")]
+        [InlineData("sms")]
+        public void OneOffScheduleWaitsUntilItsTime(string kind)
+        {
+            using (StandIn standIn = new StandIn())
+            {
+                MessageOut message = kind == "voice" ? (MessageOut)new VoiceMessage(Mobile, "Shift reminder") : new SMSMessage(Mobile, "Shift reminder");
+                message.Recurring = new Scheduled { StartDate = DateTime.Today.AddDays(2) };
+                Send(Demo(), message);
+
+                Assert.True(Seconds(standIn, " after (\\d+) s") > 12 * 3600);
+            }
+        }
+
+        [Fact]
+        public void MonthlyDayScheduleStartsOnItsWeekday()
+        {
+            using (StandIn standIn = new StandIn())
+            {
+                DateTime start = DateTime.Today.AddDays(1);
+                SMSMessage message = new SMSMessage(Mobile, "Stocktake")
+                {
+                    Recurring = new MonthlyDayRecurrence { StartDate = start, Day = (DayOfWeek)(((int)start.DayOfWeek + 3) % 7), Months = 1 }
+                };
+                Send(Demo(), message);
+
+                Assert.True(Seconds(standIn, " after (\\d+) s") >= 2 * 86400);
+            }
+        }
+
+        [Fact]
+        public void AccountSavedToAFileLoadsWithItsContactDetails()
+        {
+            string file = Path.GetTempFileName();
+            try
+            {
+                Account saved = Demo();
+                saved.ContactEmail = "rosters@example.test";
+                saved.ContactFirstName = "Kim";
+                saved.ContactPhone = "+61400000001";
+                Assert.True(saved.SaveSettings(file));
+
+                Account loaded = new Account();
+                Assert.True(loaded.LoadSettings(file));
+                Assert.Equal("rosters@example.test", loaded.ContactEmail);
+                Assert.Equal("Kim", loaded.ContactFirstName);
+                Assert.Equal("+61400000001", loaded.ContactPhone);
+            }
+            finally
+            {
+                File.Delete(file);
+                File.Delete(file + ".bak");
+            }
+        }
+
+        /// <summary>The seconds the stand-in logged for the message sent, by the pattern's group.</summary>
+        private static long Seconds(StandIn standIn, string pattern)
+        {
+            standIn.WaitForLog(l => l.Contains("  sent "));
+            return long.Parse(Regex.Match(standIn.Log.First(l => l.Contains("  sent ")), pattern).Groups[1].Value);
         }
 
         [Theory]
