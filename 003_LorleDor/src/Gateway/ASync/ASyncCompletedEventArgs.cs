@@ -1,9 +1,32 @@
+using System;
+
 namespace LorleDor.Gateway.ASync
 {
     /// <summary>
-    /// Event handler for the Sync Complete Event
+    /// Event associated with a completed command: the gateway's Return (null for a wait) and the
+    /// action that ran.
     /// </summary>
-    /// <param name="sender">Sender of the Event</param>
-    /// <param name="e">Event Parameters</param>
-    internal delegate void ASyncCompletedEventHandler(object sender, ASyncCompletedEventArgs e);
+    internal class ASyncCompletedEventArgs : EventArgs
+    {
+        private Return _return;
+        private IAction _action;
+
+        internal ASyncCompletedEventArgs(Return ret, IAction action)
+        {
+            _return = ret;
+            _action = action;
+        }
+
+        public Return Return
+        {
+            get { return _return; }
+            set { _return = value; }
+        }
+
+        public IAction Action
+        {
+            get { return _action; }
+            set { _action = value; }
+        }
+    }
 }

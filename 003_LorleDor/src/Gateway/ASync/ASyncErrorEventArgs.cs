@@ -2,7 +2,7 @@ using System;
 
 namespace LorleDor.Gateway.ASync
 {
-#if false // repeats ASyncErrorEventHandler in ASyncErrorEventArgs.2.cs (the (sender, e) form Messaging.cs uses)
+#if false // repeats ASyncErrorEventHandler in ASyncErrorEventHandler.cs (the (sender, e) form Messaging.cs uses)
         /// <summary>
     /// Delegate for System that will handle Error event
     /// </summary>
