@@ -112,7 +112,7 @@ Partial Module RosterHelpers
             cboColumns_Selected.Items.Add(StringTable.StringTable.GetMessageText(992012))
         End If
 
-        If QcYjqLa0Irl0hjHtZwJ.SalonUsage.IsSalonInUse() = True Then
+        If RosterStates.SalonUsage.IsSalonInUse() = True Then
             cboColumns_Selected.Items.Add(StringTable.StringTable.GetMessageText(992060))
         End If
 

@@ -130,11 +130,11 @@ Namespace RosterForms2
 
             ' The flag is cleared first so that only a change made during this load counts; when
             ' it is set, the rest of the setup is skipped and False is returned.
-            QcYjqLa0Irl0hjHtZwJ.LoadStatus.IsReady = False
+            RosterStates.LoadStatus.IsReady = False
 
             Me.LoadRosterForPeriod(DateFrom, UseOtherCity, _multiDateStart, _weekOf, isRangeDates, isMultiDating, isFromAlerts)
 
-            If QcYjqLa0Irl0hjHtZwJ.LoadStatus.IsReady Then
+            If RosterStates.LoadStatus.IsReady Then
                 Return False
             End If
 

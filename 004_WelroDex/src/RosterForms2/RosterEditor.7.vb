@@ -65,7 +65,7 @@ Partial Friend Class RosterEditor
             RosterSync2.RosterSyncHelpers.ImportRosterFromSimpleSalon(WelroDex.Cloud.Session.modSession.Username, generated, generateFailed, -1, -1)
             ' On failure nothing below runs, so CurrentRoster keeps its previous content.
             If generateFailed Then
-                QcYjqLa0Irl0hjHtZwJ.AutoRosterState.IsReady = True
+                RosterStates.AutoRosterState.IsReady = True
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
                 Return
             End If

@@ -2,12 +2,12 @@ Imports WelroDex
 Imports WelroDex.modEnums
 Imports WelroDex.NewLook.Colours
 
-Namespace JSfZsksshbgg9dprepx
+Namespace RosterViews
 Partial Friend Class uctPaysNewLook
     Inherits uctPays
 
     Private newRoster As Boolean
-#If False Then ' repeats the fields of uctPaysNewLook in JSfZsksshbgg9dprepx/uctPaysNewLook.vb
+#If False Then ' repeats the fields of uctPaysNewLook in RosterViews/uctPaysNewLook.vb
     Private _rosterSortOption As enmRosterSort
 
     Friend WithEvents pnlMain As Panel

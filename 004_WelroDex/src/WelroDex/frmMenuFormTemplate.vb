@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports njL165Flapyrs8Cidti
+Imports App.MenuLists
 
 Namespace WelroDex
 ''' <summary>

@@ -149,7 +149,7 @@ Partial Public Class frmNewLookMain
         rItems.Add(StringResources2.StringTable.GetMessageText(882664))
         rItems.Add(StringResources2.StringTable.GetMessageText(882698))
 
-        If QcYjqLa0Irl0hjHtZwJ.SalonUsage.IsSalonInUse() Then
+        If RosterStates.SalonUsage.IsSalonInUse() Then
             rItems.Add(StringResources2.StringTable.GetMessageText(882718))
         End If
 

@@ -15,7 +15,7 @@ Partial Public Class frmNewLookMain
     Private _sites As New List(Of frmSelectSite.clSite)
     Private _initialLoadState As Integer = 1
     Private BudgetControl As New uctNewLookBudget
-    Private _chartModel As New JSfZsksshbgg9dprepx.uctPaysNewLook
+    Private _chartModel As New RosterViews.uctPaysNewLook
     Private SalesControl As New uctNewLookSales
     Private _viewMode As ViewMode = ViewMode.Rosters
     Private _alertLoadState As AlertLoadState = AlertLoadState.NotLoaded

@@ -682,7 +682,7 @@ Partial Public Class frmNewLookMain
     End Sub
 
     Friend Shared Function CheckLicence() As Boolean
-        Return QcYjqLa0Irl0hjHtZwJ.SalonUsage.IsSalonInUse()
+        Return RosterStates.SalonUsage.IsSalonInUse()
     End Function
 
     Friend Shared Function NotLicensedForOnboarding() As Boolean

@@ -321,7 +321,7 @@ Public Class frmNewLookRosterList
 
         If _comodFiles.SiteSettings.RotatingRosters.Use Then Me.ncoCreateNew.Items.Add("Generate")
 
-        If QcYjqLa0Irl0hjHtZwJ.SalonUsage.IsSalonInUse() Then Me.ncoCreateNew.Items.Add("Simple Salon")
+        If RosterStates.SalonUsage.IsSalonInUse() Then Me.ncoCreateNew.Items.Add("Simple Salon")
     End Sub
 
     Private Function GetDateRangeString(StartDate As Date) As String

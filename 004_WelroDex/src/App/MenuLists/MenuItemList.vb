@@ -1,10 +1,10 @@
 Namespace App.MenuLists
 <Serializable()> _
 Class MenuItemList
-    Inherits List(Of njL165Flapyrs8Cidti.MenuItem2)
-    Public Overloads Function Add(ByVal MenuID As String, ByVal Menutext As String, ByVal MenuType As njL165Flapyrs8Cidti.MenuItem2.MenuKind, ByVal SubItems As List(Of njL165Flapyrs8Cidti.MenuItem2)) As Integer
-        Dim Menu As njL165Flapyrs8Cidti.MenuItem2
-        Menu = New njL165Flapyrs8Cidti.MenuItem2
+    Inherits List(Of MenuItem2)
+    Public Overloads Function Add(ByVal MenuID As String, ByVal Menutext As String, ByVal MenuType As MenuItem2.MenuKind, ByVal SubItems As List(Of MenuItem2)) As Integer
+        Dim Menu As MenuItem2
+        Menu = New MenuItem2
         Menu.MenuId = MenuID
         Menu.MenuText = Menutext
         ' Stores the caller's list by reference.

@@ -1,4 +1,4 @@
-Namespace JSfZsksshbgg9dprepx
+Namespace RosterViews
 Partial Friend Class uctPaysNewLook
     Inherits WelroDex.uctPays
 

@@ -1,4 +1,4 @@
-Namespace njL165Flapyrs8Cidti
+Namespace App.MenuLists
 <Serializable()> _
 Partial Friend Class MenuItem2
     Public MenuId As String

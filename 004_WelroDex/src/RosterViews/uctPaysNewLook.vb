@@ -3,7 +3,7 @@ Imports WelroDex.NewLook.Colours
 Imports ClientControls
 Imports RosterCalculations
 
-Namespace JSfZsksshbgg9dprepx
+Namespace RosterViews
 Partial Class uctPaysNewLook
     Inherits WelroDex.uctPays
 

@@ -1,5 +1,5 @@
 Option Explicit On
-Namespace JSfZsksshbgg9dprepx
+Namespace RosterViews
 <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class cntRoster
     Inherits WelroDex.uctPays

@@ -2,9 +2,9 @@ Imports WelroDex.modMain
 Imports WelroDex.modEnums
 Imports WelroDex
 Imports C1.Win.C1Report
-Imports JSfZsksshbgg9dprepx
+Imports RosterViews
 
-Namespace JSfZsksshbgg9dprepx
+Namespace RosterViews
 Partial Friend Class uctPaysNewLook
     Inherits WelroDex.uctPays
 

@@ -1,4 +1,4 @@
-Namespace QcYjqLa0Irl0hjHtZwJ
+Namespace RosterStates
 Friend Module SalonUsage
  Public Function IsSalonInUse() As Boolean
   Return QuerySimpleSalonInUse()

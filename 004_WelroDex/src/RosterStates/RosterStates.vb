@@ -1,4 +1,4 @@
-Namespace QcYjqLa0Irl0hjHtZwJ
+Namespace RosterStates
 ''' <summary>
 ''' Set while a roster period loads: cleared before the load starts, set when the load was
 ''' stopped, so the editor gives up on the rest of its setup.

@@ -1,6 +1,6 @@
 Imports WelroDex
 
-Namespace JSfZsksshbgg9dprepx
+Namespace RosterViews
 Partial Friend Class uctPaysNewLook
     Inherits uctPays
 
