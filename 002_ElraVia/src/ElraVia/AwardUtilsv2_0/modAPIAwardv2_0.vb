@@ -20,33 +20,33 @@ Partial Public Module modAPIAwardv2_0
         ''' index 1.
         ''' </summary>
         Private Sub ApplyDayAndPeriodAdditions(ByRef row As modAPIAwardCollatedRowv2_0.CollatedTimesheetRow, startDate As Date, group As Core.Group, roles As List(Of String), code As String, calc As Core.Calc, columnIndex As Integer, ByRef publicHolidays As List(Of List(Of Core.Timesheet.PHPart)), singleWeek As Boolean, staff As Core.StaffListItem)
-            Dim workedTotals As New tYVTSf8Q0nhm8CeZ7F3, anyHoursTotals As New tYVTSf8Q0nhm8CeZ7F3
+            Dim workedTotals As New PeriodAllocation, anyHoursTotals As New PeriodAllocation
 
             ' Both arrays always hold 14 days. In single-week mode, days 7-13 are never filled and
             ' stay 0.
             Dim overtimeMinutes(13), phMinutes(13) As Integer
             For dayIndex = 0 To If(Not singleWeek, 13, 6)
                 Dim weekIndex = If(dayIndex >= 7, 1, 0)
-                anyHoursTotals.CDLkRkhAuyv(dayIndex) = row.Days(dayIndex).TotalMinutesInclRoles
-                workedTotals.CDLkRkhAuyv(dayIndex) = row.Days(dayIndex).TotalMinutes(roles, True)
+                anyHoursTotals.DayBuckets(dayIndex) = row.Days(dayIndex).TotalMinutesInclRoles
+                workedTotals.DayBuckets(dayIndex) = row.Days(dayIndex).TotalMinutes(roles, True)
                 overtimeMinutes(dayIndex) = row.Days(dayIndex).TotalOTMinutes
                 phMinutes(dayIndex) = row.Days(dayIndex).TotalPHMinutes(roles, True)
                 ' Only a day whose worked minutes are all public-holiday minutes is zeroed. A day
                 ' mixing PH and other hours keeps its full total, PH minutes included.
                 ' anyHoursTotals and phMinutes are never zeroed.
                 If group.PHHoursDoNotCountAsWorked Then
-                    If workedTotals.CDLkRkhAuyv(dayIndex) = phMinutes(dayIndex) Then workedTotals.CDLkRkhAuyv(dayIndex) = 0
+                    If workedTotals.DayBuckets(dayIndex) = phMinutes(dayIndex) Then workedTotals.DayBuckets(dayIndex) = 0
                 End If
 
                 ' Called only once the day's totals are final, including the zeroing above.
-                ppj94d5R4Un(workedTotals, dayIndex, weekIndex)
-                ppj94d5R4Un(anyHoursTotals, dayIndex, weekIndex)
+                UpdateCounters(workedTotals, dayIndex, weekIndex)
+                UpdateCounters(anyHoursTotals, dayIndex, weekIndex)
             Next
 
             ' Runs once after every day is filled in, before the second loop reads the fields of
             ' either total.
-            Qrc94CEZbk4(workedTotals, calc.Figure)
-            Qrc94CEZbk4(anyHoursTotals, calc.Figure)
+            SpreadAmountAcrossDays(workedTotals, calc.Figure)
+            SpreadAmountAcrossDays(anyHoursTotals, calc.Figure)
 
             For dayIndex = 0 To If(Not singleWeek, 13, 6)
                 startDate.AddDays(dayIndex)
@@ -64,10 +64,10 @@ Partial Public Module modAPIAwardv2_0
                         ' 1000). The test is strict: with Figure 5, a run of exactly 300 minutes
                         ' does not qualify.
                         If row.Days(dayIndex).MaxMinutesWithNoBreak(roles) > calc.Figure * 60 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
                             ' A day with no splits gets a new one dated to that day with this
                             ' code, so that split 0 exists before the addition.
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += 60 * 1000 'add a unit
 
@@ -78,8 +78,8 @@ Partial Public Module modAPIAwardv2_0
                         ' In these threshold cases, Figure2 is the hours threshold (strictly
                         ' greater) and Figure is the hours added.
                         If row.Days(dayIndex).TotalMinutes(roles, True) > calc.Figure2 * 60 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -90,8 +90,8 @@ Partial Public Module modAPIAwardv2_0
                         ' The False argument to TotalMinutes is the only difference from the case
                         ' above.
                         If row.Days(dayIndex).TotalMinutes(roles, False) > calc.Figure2 * 60 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -102,8 +102,8 @@ Partial Public Module modAPIAwardv2_0
                         ' An empty role list is passed in place of roles; that is the only
                         ' difference from the first threshold case.
                         If row.Days(dayIndex).TotalMinutes(New List(Of String), True) > calc.Figure2 * 60 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -112,8 +112,8 @@ Partial Public Module modAPIAwardv2_0
 
                     Case CalcType.Add_this_to_each_day_worked_over_this_many_hours_straight
                         If row.Days(dayIndex).MaxMinutesWithNoBreak(roles) > calc.Figure2 * 60 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -125,8 +125,8 @@ Partial Public Module modAPIAwardv2_0
                         ' Qualifies only when the longest unbroken run equals the day's whole
                         ' total and that total exceeds Figure2 hours.
                         If maxUnbroken = totalMinutes AndAlso totalMinutes > calc.Figure2 * 60 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -136,9 +136,9 @@ Partial Public Module modAPIAwardv2_0
                     Case CalcType.Add_this_to_each_day_worked
                         ' Uses workedTotals, so a PH-only day zeroed above does not qualify when
                         ' PHHoursDoNotCountAsWorked is set.
-                        If workedTotals.CDLkRkhAuyv(dayIndex) > 0 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                        If workedTotals.DayBuckets(dayIndex) > 0 Then
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -148,9 +148,9 @@ Partial Public Module modAPIAwardv2_0
                     Case CalcType.Add_this_to_each_day_with_any_hours
                         ' anyHoursTotals comes from TotalMinutesInclRoles and is never zeroed for
                         ' public holidays.
-                        If anyHoursTotals.CDLkRkhAuyv(dayIndex) > 0 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                        If anyHoursTotals.DayBuckets(dayIndex) > 0 Then
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -159,8 +159,8 @@ Partial Public Module modAPIAwardv2_0
 
                     Case CalcType.Add_this_to_each_public_holiday_worked
                         If phMinutes(dayIndex) > 0 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -172,8 +172,8 @@ Partial Public Module modAPIAwardv2_0
                         ' for a single week. A holiday qualifies only when no PH minutes were
                         ' worked on it.
                         If publicHolidays(dayIndex).Count > 0 AndAlso phMinutes(dayIndex) = 0 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -181,14 +181,14 @@ Partial Public Module modAPIAwardv2_0
                         End If
 
                     Case CalcType.Add_this_to_each_week_worked
-                        ' When HfUkRF1vUlH is 0, the whole Figure goes to the last day of the week
-                        ' (6 or 13) if that week's DqpkRQ2ABBu is above 0. That day gets a split
+                        ' When Head is 0, the whole Figure goes to the last day of the week
+                        ' (6 or 13) if that week's RangeBounds is above 0. That day gets a split
                         ' even if it had no hours. In single-week mode, day 13 is never reached,
                         ' so week 1 gets nothing.
-                        If workedTotals.HfUkRF1vUlH = 0 Then
-                            If (dayIndex = 6 AndAlso workedTotals.DqpkRQ2ABBu(0) > 0) OrElse (dayIndex = 13 AndAlso workedTotals.DqpkRQ2ABBu(1) > 0) Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                        If workedTotals.Head = 0 Then
+                            If (dayIndex = 6 AndAlso workedTotals.RangeBounds(0) > 0) OrElse (dayIndex = 13 AndAlso workedTotals.RangeBounds(1) > 0) Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                                 shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -196,16 +196,16 @@ Partial Public Module modAPIAwardv2_0
                             End If
                         Else
                             ' Otherwise the amount is spread over days with worked minutes. The
-                            ' day matching J6pkR6g3pNK for the week gets ohskR1bR4xM hours, and
-                            ' every other qualifying day gets ux7kRdtYgxF hours.
-                            If workedTotals.CDLkRkhAuyv(dayIndex) > 0 Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            ' day matching TailCounts for the week gets Ratios hours, and
+                            ' every other qualifying day gets Weights hours.
+                            If workedTotals.DayBuckets(dayIndex) > 0 Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
-                                If dayIndex = workedTotals.J6pkR6g3pNK(weekIndex) Then
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.ohskR1bR4xM(weekIndex) * 60000
+                                If dayIndex = workedTotals.TailCounts(weekIndex) Then
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.Ratios(weekIndex) * 60000
                                 Else
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.ux7kRdtYgxF(weekIndex) * 60000
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.Weights(weekIndex) * 60000
                                 End If
 
                                 shift = Nothing
@@ -213,10 +213,10 @@ Partial Public Module modAPIAwardv2_0
                         End If
 
                     Case CalcType.Add_this_to_each_week_with_any_hours
-                        If anyHoursTotals.HfUkRF1vUlH = 0 Then
-                            If (dayIndex = 6 AndAlso anyHoursTotals.DqpkRQ2ABBu(0) > 0) OrElse (dayIndex = 13 AndAlso anyHoursTotals.DqpkRQ2ABBu(1) > 0) Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                        If anyHoursTotals.Head = 0 Then
+                            If (dayIndex = 6 AndAlso anyHoursTotals.RangeBounds(0) > 0) OrElse (dayIndex = 13 AndAlso anyHoursTotals.RangeBounds(1) > 0) Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                                 shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
@@ -225,14 +225,14 @@ Partial Public Module modAPIAwardv2_0
                         Else
                             ' Same split as the week-worked case, but it counts any hours,
                             ' including PH-only days.
-                            If anyHoursTotals.CDLkRkhAuyv(dayIndex) > 0 Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            If anyHoursTotals.DayBuckets(dayIndex) > 0 Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
-                                If dayIndex = anyHoursTotals.J6pkR6g3pNK(weekIndex) Then
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.ohskR1bR4xM(weekIndex) * 60000
+                                If dayIndex = anyHoursTotals.TailCounts(weekIndex) Then
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.Ratios(weekIndex) * 60000
                                 Else
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.ux7kRdtYgxF(weekIndex) * 60000
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.Weights(weekIndex) * 60000
                                 End If
 
                                 shift = Nothing
@@ -240,28 +240,28 @@ Partial Public Module modAPIAwardv2_0
                         End If
 
                     Case CalcType.Add_this_to_each_fortnight_worked
-                        If workedTotals.HfUkRF1vUlH = 0 Then
+                        If workedTotals.Head = 0 Then
                             ' Lands only on day 13, so this branch adds nothing in single-week
                             ' mode.
-                            If dayIndex = 13 AndAlso workedTotals.obPkRa8Eudu > 0 Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            If dayIndex = 13 AndAlso workedTotals.Offset > 0 Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                                 shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
                                 shift = Nothing
                             End If
                         Else
-                            ' The day matching WJWkRPQRyQ5 gets otakR5wt3bj hours, and every other
-                            ' day with worked minutes gets uJhkRCoZ1EA hours.
-                            If workedTotals.CDLkRkhAuyv(dayIndex) > 0 Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            ' The day matching Tail gets Bias hours, and every other
+                            ' day with worked minutes gets Threshold hours.
+                            If workedTotals.DayBuckets(dayIndex) > 0 Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
-                                If dayIndex = workedTotals.WJWkRPQRyQ5 Then
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.otakR5wt3bj * 60000
+                                If dayIndex = workedTotals.Tail Then
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.Bias * 60000
                                 Else
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.uJhkRCoZ1EA * 60000
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += workedTotals.Threshold * 60000
                                 End If
 
                                 shift = Nothing
@@ -269,24 +269,24 @@ Partial Public Module modAPIAwardv2_0
                         End If
 
                     Case CalcType.Add_this_to_each_fortnight_with_any_hours
-                        If anyHoursTotals.HfUkRF1vUlH = 0 Then
-                            If dayIndex = 13 AndAlso anyHoursTotals.obPkRa8Eudu > 0 Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                        If anyHoursTotals.Head = 0 Then
+                            If dayIndex = 13 AndAlso anyHoursTotals.Offset > 0 Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                                 shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
                                 shift = Nothing
                             End If
                         Else
-                            If anyHoursTotals.CDLkRkhAuyv(dayIndex) > 0 Then
-                                Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                                If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            If anyHoursTotals.DayBuckets(dayIndex) > 0 Then
+                                Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                                If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
-                                If dayIndex = anyHoursTotals.WJWkRPQRyQ5 Then
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.otakR5wt3bj * 60000
+                                If dayIndex = anyHoursTotals.Tail Then
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.Bias * 60000
                                 Else
-                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.uJhkRCoZ1EA * 60000
+                                    shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += anyHoursTotals.Threshold * 60000
                                 End If
 
                                 shift = Nothing
@@ -297,7 +297,7 @@ Partial Public Module modAPIAwardv2_0
                         ' No split is created here, so a day without splits gets nothing. Every
                         ' split with a blank role or a listed role gets the full Figure; for
                         ' example, two such splits at Figure 0.5 get 30000 each.
-                        Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
+                        Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
                         For splitIndex = 0 To shift.Splits.Count - 1
                             If shift.Splits(splitIndex).Role = "" OrElse roles.Contains(shift.Splits(splitIndex).Role) Then
                                 shift.Splits(splitIndex).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
@@ -309,8 +309,8 @@ Partial Public Module modAPIAwardv2_0
                         ' Overtime minutes come from TotalOTMinutes with no role filter, unlike
                         ' the other day totals.
                         If overtimeMinutes(dayIndex) > calc.Figure2 * 60 Then
-                            Dim shift = mAC94qI4Hss(row, startDate, dayIndex, staff)
-                            If shift.Splits.Count = 0 Then shift.Splits.Add(QYr946WkudD(startDate.AddDays(dayIndex), code))
+                            Dim shift = GetOrCreateShift(row, startDate, dayIndex, staff)
+                            If shift.Splits.Count = 0 Then shift.Splits.Add(CreateSplit(startDate.AddDays(dayIndex), code))
 
                             shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 += calc.Figure * 60000
 
