@@ -41,22 +41,6 @@ Public NotInheritable Class ControlLayout
         Apply(ctl)
     End Sub
 
-    ''' <summary>
-    ''' Lays a panel out again once its rebuilt children are in (the other fill of the same
-    ''' roster-types panel in frmLorvoNoConfig ends the same way, with Apply).
-    ''' </summary>
-    Public Shared Sub acWx7JVO7n(ByVal ctl As Control)
-        Apply(ctl)
-    End Sub
-
-    ''' <summary>
-    ''' The wait cursor over the form while its panels are switched; the caller puts it back with
-    ''' ResetCursor.
-    ''' </summary>
-    Public Shared Sub vCBxwVtNuK(ByVal ctl As Control)
-        SetWaitCursor(ctl)
-    End Sub
-
     Public Shared Sub BeginUpdate(ByVal ctl As Control)
         SuspendDrawing(ctl)
     End Sub

@@ -37,7 +37,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         ' The second tab shows the confirmed and declined grid, so the layout follows the grid
         ' that is visible.
         If Me.tcRequests.SelectedIndex = 1 Then WhichGrid = Me.grdConfirmedDeclinedRequests
-        ControlTools.ControlLayout.vCBxwVtNuK(Me)
+        ControlTools.ControlLayout.SetWaitCursor(Me)
         ' The sender's own label holds the toggle state. The property and method are reached by
         ' name, so any sender must expose them. Swapping one message for the other flips the state
         ' that ShowColsForGrid reads.

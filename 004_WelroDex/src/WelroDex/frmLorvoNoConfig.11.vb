@@ -140,7 +140,7 @@ Partial Public Class frmLorvoNoConfig
                 Application.DoEvents()
             Next
         End Using
-        ControlTools.ControlLayout.acWx7JVO7n(fpRosterTypes)
+        ControlTools.ControlLayout.Apply(fpRosterTypes)
     End Sub
 
     Private Sub OnSortColumn(sender As Object, e As SortColEventArgs) Handles grdSSStaff.AfterSort
