@@ -32,7 +32,7 @@ Partial Friend Class NewLookStaffForm
     Public Sub SelectStoreByName(ByVal lngID As String)
         ' The first store with a matching ID wins. No match falls back to the first item.
         For intCnt As Integer = 0 To cboStore.Count - 1
-            If CType(cboStore.KeyValue(intCnt), StoreItem).m6624yX2dNw = lngID Then
+            If CType(cboStore.KeyValue(intCnt), StoreItem).StoreID = lngID Then
                 cboStore(False) = intCnt
                 Exit Sub
             End If
@@ -122,7 +122,7 @@ Partial Friend Class NewLookStaffForm
         Dim strStoreID As String
         ' -1 means no store is selected, and an empty store ID is passed on.
         If cboStore(False) <> -1 Then
-            strStoreID = CType(cboStore.SelectedKey, StoreItem).m6624yX2dNw
+            strStoreID = CType(cboStore.SelectedKey, StoreItem).StoreID
         Else
             strStoreID = ""
         End If
@@ -146,7 +146,7 @@ Partial Friend Class NewLookStaffForm
 
         Dim strStoreID As String
         If cboStore(False) <> -1 Then
-            strStoreID = CType(cboStore.SelectedKey, StoreItem).m6624yX2dNw
+            strStoreID = CType(cboStore.SelectedKey, StoreItem).StoreID
         Else
             strStoreID = ""
         End If

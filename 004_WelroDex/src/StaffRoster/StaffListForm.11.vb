@@ -53,7 +53,7 @@ Partial Class StaffListForm
             End Get
         End Property
 
-        Public ReadOnly Property m6624yX2dNw As String
+        Public ReadOnly Property StoreID As String
             Get
                 Return Value
             End Get

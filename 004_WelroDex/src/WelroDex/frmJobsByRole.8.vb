@@ -7,7 +7,7 @@ Partial Public Class frmJobsByRole
 
 #Region "Variables"
 
-    Private Nad5D65XMBO As Boolean
+    Private _isLoading As Boolean
 
 #End Region
 
@@ -92,7 +92,7 @@ Partial Public Class frmJobsByRole
     End Sub
 
     Private Sub OnFilterKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        If Me.Nad5D65XMBO Then Exit Sub
+        If Me._isLoading Then Exit Sub
         ' Filtering needs the IsForFiltering column; until the grid has been built, nothing
         ' happens.
         If Me.grdTimeSheets.Cols.IndexOf("IsForFiltering") < 0 Then Exit Sub
@@ -106,7 +106,7 @@ Partial Public Class frmJobsByRole
     End Sub
 
     ''' <summary>
-    ''' Unlike the key and refresh handlers, this runs even while Nad5D65XMBO is True.
+    ''' Unlike the key and refresh handlers, this runs even while _isLoading is True.
     ''' </summary>
     Private Sub OnFilterChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         If Me.grdTimeSheets.Cols.IndexOf("IsForFiltering") >= 0 Then
@@ -115,7 +115,7 @@ Partial Public Class frmJobsByRole
     End Sub
 
     Private Sub OnFilterRefresh(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Me.Nad5D65XMBO Then Exit Sub
+        If Me._isLoading Then Exit Sub
         If Me.grdTimeSheets.Cols.IndexOf("IsForFiltering") < 0 Then Exit Sub
         Dim aFilter As String = Me.cmbStaffList.Text
         If Me.grdTimeSheets.Cols.IndexOf("IsForFiltering") >= 0 Then
@@ -164,7 +164,7 @@ Partial Public Class frmJobsByRole
 
     Private Sub OnRoleComboChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbStaffList.TextChanged
 
-        If Me.Nad5D65XMBO Then Exit Sub
+        If Me._isLoading Then Exit Sub
 
         If Me.grdTimeSheets.Cols.IndexOf("Group") < 0 Then Exit Sub
 
@@ -220,14 +220,14 @@ Partial Public Class frmJobsByRole
     Private Sub OnRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Lets pending window messages run before the refresh starts.
         Application.DoEvents()
-        If Not Me.Nad5D65XMBO Then
+        If Not Me._isLoading Then
             Me.RefreshInfo()
         End If
     End Sub
 
     Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs)
         Application.DoEvents()
-        If Not Me.Nad5D65XMBO Then
+        If Not Me._isLoading Then
             Me.RefreshInfo()
         End If
     End Sub
