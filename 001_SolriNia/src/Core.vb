@@ -495,7 +495,17 @@ Partial Public Class Core
                 ' left out unless forced.
                 If ForceIncludeValuesRegardlessOfChange OrElse ObjNew <> ObjOrig Then
                     outAtomicValueChanged = True
-                    XML &= FormatXMLValueForOutput(ObjNew)
+                    Dim objOut As Object = ObjNew
+                    If objOut Is Nothing Then
+                        If objType Is GetType(String) Then
+                            objOut = ""
+                        ElseIf objType Is GetType(Boolean) Then
+                            objOut = False
+                        ElseIf objType Is GetType(Date) Then
+                            objOut = Now
+                        End If
+                    End If
+                    XML &= FormatXMLValueForOutput(objOut)
                 End If
         End Select
     End Sub
