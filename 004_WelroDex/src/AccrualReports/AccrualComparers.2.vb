@@ -48,7 +48,7 @@ Namespace AccrualReports
                 .AddText(CStr(LookupString(245782)))
                 .AddText(StringTable.StringTable.GetMessageText(320756))
 
-                lblnShowFinancials = IsAllowed(_comodFiles.Access, enumUserPerm.SEE_FINANCIALS)
+                lblnShowFinancials = IsAllowed(_comodFiles.Access, enumUserPerm.SEE_FINANCIALS) OrElse
                 IsAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS)
 
                 ' The heading, each row and the column styling all add the rate column under this
@@ -279,6 +279,7 @@ Namespace AccrualReports
 
             Catch x As Exception
 
+                MessageDialogs.MessageBoxCompat.ShowMessage(frmMain, x.Message, MsgBoxStyle.OkOnly, Nothing)
                 BuildTimesheetReport = False
 
             End Try
