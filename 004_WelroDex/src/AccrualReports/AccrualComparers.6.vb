@@ -139,7 +139,7 @@ Partial Module AccrualComparers
                       GridAccruals(lRow2, 3) = "-" & Format(.Minutes / 60, "#,##0." & New String("0"c, PayGroup.RoundAccrualsToDP))
                   End Select
 
-                  Dim iAccrual As Integer = PayGroup.Groups(iGroup).IndexOfAccrual(lAccrualHist(iHist).Name)
+                  Dim iAccrual As Integer = If(iGroup <> -1, PayGroup.Groups(iGroup).IndexOfAccrual(lAccrualHist(iHist).Name), -1)
 
                   GridAccruals(lRow2, 4) = Format(sngTotal, "#,##0." & New String("0"c, PayGroup.RoundAccrualsToDP))
 
