@@ -43,9 +43,9 @@ Partial Module AccrualComparers
         section = New clPrintData.SectionDetail(StringTable.StringTable.GetMessageText(366526) & fsStaffName & CStr(LookupString(514634)) & Format(fdEndDate, CStr(LookupString(247118))), 50, 28, 100, False)
 
         header = New clPrintData.HeadingRowDetail(40, enumTextAlignment.MiddleCentre, 14, FontStyle.Bold, False)
-        header.Cells.AddText("STAFF CODE", , , , False, Nothing)
         header.Cells.AddText("ACCRUAL ", , , , False, Nothing)
         header.Cells.AddText(("DUE DATE"), , , , False, Nothing)
+        header.Cells.AddText(("TYPE"), , , , False, Nothing)
         header.Cells.AddText(("TIME"), , , , False, Nothing)
         header.Cells.AddText(("COMMENT"), , , , False, Nothing)
         section.HeadingRows.Add(header)
@@ -184,7 +184,7 @@ Partial Module AccrualComparers
                 If fsSite = "" OrElse fsSite = CStr(LookupString(25274)) OrElse StaffList(lnIdx).Sites.Contains(fsSite) Then
                     If fbIncludeTerminated OrElse Not IsEntryTerminated(StaffList(lnIdx)) Then
                         lnGroupIdx = loPayGroup.IndexOfGroup(StaffList(lnIdx).PayGroup)
-                        If loPayGroup.Groups(lnGroupIdx).Accruals.Count > 0 Then
+                        If lnGroupIdx <> -1 AndAlso loPayGroup.Groups(lnGroupIdx).Accruals.Count > 0 Then
                             ' In all-staff mode, employees without a start date are skipped
                             ' instead of falling back to now.
                             If StaffList(lnIdx).StartDateSet Then
