@@ -120,17 +120,19 @@ Partial Module RosterHelpers
         If AppSettings.ControlHelpers.CaptureInProgress Then
             Dim optionsForm As New PayrollPrinting.PrintOptionsForm(HeaderTitle, HeaderSubtitle, CStr(LookupText(836072)), StringTable.StringTable.GetMessageText(219432), fileName, printData, showAll, False, Nothing, Nothing, "", Nothing, False, False, "", False, False, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
             optionsForm.ShowDialog()
+            optionsForm.Dispose()
             Exit Sub
         End If
         Dim printForm As New RosterPrinting.RosterPrintForm(HeaderTitle, HeaderSubtitle, CStr(LookupText(836072)), StringTable.StringTable.GetMessageText(219432), fileName, printData, showAll, False, Nothing, Nothing, "", Nothing, False, False, "", False, False, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
         printForm.ShowDialog()
+        printForm.Dispose()
     End Sub
 
     Sub PopulateSubmittedList(ByVal userName As String, ByVal weekStart As Date, ByVal columns As List(Of String), ByRef lvList As ListView, ByRef submitted As clSubmitted, ByVal byHours As Boolean)
         ' The pay group is looked up on both paths but only the hours path uses it.
         Dim payGroup As clGroups.clPayGroup = _comodFiles.Groups.GetPayGroupAt(weekStart)
         If Not byHours Then
-            RosterPrinting2.RosterPrintHelper.PopulateRosterListView(modSession.Username, weekStart, submitted, columns, lvList)
+            RosterPrinting2.RosterPrintHelper.PopulateRosterListView(userName, weekStart, submitted, columns, lvList)
         Else
             RosterPrinting2.RosterPrintHelper.PopulateHoursListView(payGroup, weekStart, submitted, columns, lvList)
         End If
