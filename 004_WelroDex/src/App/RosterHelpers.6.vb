@@ -142,10 +142,9 @@ Partial Module RosterHelpers
                                     iIndex = CInt(Math.Ceiling((pd.Days + 1) / 7) - 1)
                                     iIndex = iIndex Mod lRoster.Count
                                 End If
-                                ' SortedList.Add throws ArgumentException on a duplicate key, so
-                                ' two leave records for this staff on the same date stop the call
-                                ' here.
-                                dIndex.Add(dLeave, iIndex)
+                                ' Two leave records for this staff on the same date give the
+                                ' same key, so the date is entered only once.
+                                dIndex(dLeave) = iIndex
                             End If
                         End If
                     Next
