@@ -139,7 +139,7 @@ Partial Module RosterHelpers
                 LoadSite(frm, True, New clAccess.Site, Cloud.Session.modSession.OrigUsername, False)
             End If
         Else
-            If Not LoadSite(frm, True, _comodMain.Clone(Of clAccess.Site)(_comodFiles.Access.Sites(indx)), _comodFiles.Access.Sites(indx).Username, False) Then
+            If indx = -1 OrElse Not LoadSite(frm, True, _comodMain.Clone(Of clAccess.Site)(_comodFiles.Access.Sites(indx)), _comodFiles.Access.Sites(indx).Username, False) Then
                 Return False
             End If
             SiteName = _comodFiles.Access.Sites(indx).Name
