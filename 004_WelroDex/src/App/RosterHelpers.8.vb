@@ -164,7 +164,7 @@ Namespace App
                     End If
                 Else
                     If shift.Splits.Count = 0 Then
-                        shift.Splits.Add(CType(FormatDateWithPattern(at1.StartDate, depVal2), ObsaTo.Core.Timesheet.Split))
+                        shift.Splits.Add(CreateSplit(at1.StartDate, depVal2))
                     End If
                     shift.Splits(0).TSColumns(columnIndex).MinsNoSpanTimes1000 = 0
                 End If
@@ -249,7 +249,7 @@ Namespace App
                             ' as a clone.
                             m = df(j).Span.EndTime
                             df(j).Span.EndTime = roots(i).Span.StartTime
-                            If Not roots(i).Span.Contains(df(j).Span.EndTime, True) Then
+                            If Not roots(i).Span.Contains(m, True) Then
                                 newSplit = _comodMain.Clone(Of clSplit)(df(j))
                                 newSplit.Span.StartTime = roots(i).Span.EndTime
                                 newSplit.Span.EndTime = m
