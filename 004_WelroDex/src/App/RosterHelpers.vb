@@ -78,9 +78,9 @@ Partial Module RosterHelpers
         If Not Depts.Use Then Return JobTitles
         If Access.AllDepartmentsAccessible() Then Return JobTitles
 
-        ' When filtering applies, the result is every known department name that also appears in
-        ' the user's accessible list, in the order GetAllDepartmentNames gives.
-        Return Depts.GetAllDepartmentNames().Intersect(Access.Users(Access.LoggedInUserIndex).AccessibleDepartments).ToList()
+        ' When filtering applies, the result is every passed job title that also appears in
+        ' the user's accessible list, in the order the titles were passed.
+        Return JobTitles.Intersect(Access.Users(Access.LoggedInUserIndex).AccessibleDepartments).ToList()
 
     End Function
 
