@@ -104,6 +104,7 @@ Namespace App.Ui
             titlesectiondetail.Height += 5
             titlesectiondetail.Cells.AddText("")
             titlesectiondetail.Cells.AddText("")
+            titlesectiondetail.Cells.AddText("")
             ' The title cells come in groups of three, one group each over the paid, rostered and
             ' clocked columns.
             titlesectiondetail.Cells.AddText(CStr(GetServiceObject(226314)))
