@@ -162,6 +162,7 @@ Partial Friend Class PrintOptionsForm
 		Me.PreviewDialog.Document = Me.PrintDocument
 		Me.PreviewDialog.WindowState = FormWindowState.Maximized
 		Call Me.PreviewDialog.ShowDialog(Me)
+		Call Me.PreviewDialog.Dispose()
 
 		Me._isDisposing = False
 	End Sub
