@@ -78,12 +78,12 @@ Partial Friend Class AvailabilityForm
         'Get total days between weeks 
         dteCounter = dteStart.Value
 
-        'Add days to a string list of format yyyy-MM-dd 
+        'Add the weekday name (the tab caption) of each day in the range 
         Do Until dteCounter.Date > dteEnd.Value.Date
             ' These keys must match the tab captions exactly, since tabs are kept or hidden by
             ' comparing their Text.
-            If Not strDays.Contains(dteCounter.ToString("yyyy-MM-dd")) Then
-                strDays.Add(dteCounter.ToString("yyyy-MM-dd"))
+            If Not strDays.Contains(WeekdayName(Weekday(dteCounter, FirstDayOfWeek.Monday), False, FirstDayOfWeek.Monday)) Then
+                strDays.Add(WeekdayName(Weekday(dteCounter, FirstDayOfWeek.Monday), False, FirstDayOfWeek.Monday))
             End If
             dteCounter = dteCounter.AddDays(1)
         Loop
@@ -125,6 +125,8 @@ Partial Friend Class AvailabilityForm
                     _dayTabs.TabPages.Add(tbpTab)
                 End If
             Next
+
+            If tbcDays.TabPages.Count = 0 Then RebuildDayTabs()
 
             LoadDay()
 
