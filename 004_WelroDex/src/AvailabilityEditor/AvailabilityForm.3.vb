@@ -179,6 +179,10 @@ Partial Class AvailabilityForm
         SaveDayAvailability()
         lnDay = CType(tbcDays.SelectedTab.Tag, Integer)
 
+        If _dataSource IsNot Nothing Then
+            _dataSource.Dispose()
+        End If
+
         _dataSource = New DaySelection.DaySelectionForm(Me,
                                                         lnDay,
                                                         dteStart.Value,
