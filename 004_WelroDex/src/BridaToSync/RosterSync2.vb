@@ -38,7 +38,8 @@ Module RosterSync2
         For i = 0 To LookupEntries.Count - 1
             If LookupEntries(i).Split("/")(0) = Elem Then
                 Dim etemp As New List(Of String)
-                Dim Code As String = LookupEntries(i).Split("/")(1)
+                Dim Parts As String() = LookupEntries(i).Split("/")
+                Dim Code As String = If(Parts.Length > 1, Parts(1), "")
                 If Trim(Code) <> "" Then
                     etemp.Add(Code)
                 End If
@@ -98,8 +99,10 @@ Module RosterSync2
                        ElseIf ii Is Nothing Then
                            Return 9999
                        Else
-                           If i.IsMasterSite Then
+                           If i.IsMasterSite AndAlso Not ii.IsMasterSite Then
                                Return -1
+                           ElseIf ii.IsMasterSite AndAlso Not i.IsMasterSite Then
+                               Return 1
                            Else
                                Return i.SiteName.ToUpper.CompareTo(ii.SiteName.ToUpper)
                            End If
@@ -492,6 +495,7 @@ Module RosterSync2
             Dim ShortWords As New List(Of String)
             Dim Originals As New SortedList(Of String, String)
             For Each Word As String In Words
+                If Word = "" Then Continue For
                 Dim ShortWord As String = If(Len(Word) > 3, AbbreviateWord(Word, True), Word)
                 ShortWords.Add(ShortWord)
                 ' When two words abbreviate the same way, only the first word is recorded as the
@@ -602,6 +606,7 @@ Module RosterSync2
                 End If
                 If Not Found Then
                     AllowanceRoles.Add(SI.RosterTypeMappings.Keys(MapIx), AllowanceName)
+                    If RoleColours.ContainsKey(AllowanceName) Then Continue For
                     RoleColours.Add(AllowanceName, New clColours.clRoleColour)
                     RoleColours(AllowanceName).RoleName = AllowanceName
                     Dim BackColour As Color = Color.White
