@@ -172,6 +172,7 @@ Friend Class ButtonListPanel
     Public Property SelectedItemData As Object
         Get
             If _ItemData.Count = 0 Then Return Nothing
+            If _SelectedIndex < 0 OrElse _SelectedIndex > _ItemData.Count - 1 Then Return Nothing
             Return _ItemData(_SelectedIndex)
         End Get
         Set(value As Object)
@@ -199,9 +200,8 @@ Friend Class ButtonListPanel
             DisplayListStartIndex = 0
             ' Pages from the start using _ItemsShowing from the last draw.
             Do Until DisplayListStartIndex <= _SelectedIndex AndAlso DisplayListStartIndex + _ItemsShowing - 1 >= _SelectedIndex
-                If DisplayListStartIndex + _ItemsShowing - 1 <= _Items.Count Then
-                    DisplayListStartIndex += _ItemsShowing - 1
-                End If
+                If _ItemsShowing < 1 OrElse DisplayListStartIndex + _ItemsShowing - 1 > _Items.Count Then Exit Do
+                DisplayListStartIndex += Math.Max(1, _ItemsShowing - 1)
             Loop
         End If
         DrawButtons()
@@ -213,12 +213,12 @@ Friend Class ButtonListPanel
     'Moves the display so that the selected item is visible
     Private Sub ScrollToSelectedItem()
         ' Uses _ItemsShowing from the last draw, so it needs a DrawButtons call first.
-        If DisplayListStartIndex + _ItemsShowing > _SelectedIndex Then
+        If Not (DisplayListStartIndex <= _SelectedIndex AndAlso DisplayListStartIndex + _ItemsShowing > _SelectedIndex) Then
             DisplayListStartIndex = 0
             Do
                 If DisplayListStartIndex <= _SelectedIndex AndAlso DisplayListStartIndex + _ItemsShowing > _SelectedIndex Then Exit Do
                 If DisplayListStartIndex + _ItemsShowing < _Items.Count Then
-                    DisplayListStartIndex += _ItemsShowing - 1
+                    DisplayListStartIndex += Math.Max(1, _ItemsShowing - 1)
                 Else
                     DisplayListStartIndex = _Items.Count - _ItemsShowing - 1
                     Exit Do
@@ -269,6 +269,7 @@ Friend Class ButtonListPanel
     'Style role for each button
     Public Function GetItemRole(Index As Integer) As ButtonRole
         If _ItemColorData.Count = 0 Then Return ButtonRole.Plain
+        If Index < 0 OrElse Index > _ItemColorData.Count - 1 Then Return ButtonRole.Plain
         Return _ItemColorData(Index)
     End Function
 
@@ -363,6 +364,11 @@ Friend Class ButtonListPanel
 
         ' Every redraw builds all buttons from scratch. Buttons holds only the ones from this
         ' draw.
+        For Each OldButton As NewButton In Buttons
+            Dim OldFont As Font = OldButton.Font
+            OldButton.Dispose()
+            OldFont.Dispose()
+        Next
         Controls.Clear()
         Buttons = New List(Of NewButton)
 
@@ -453,7 +459,9 @@ Friend Class ButtonListPanel
         If _RefreshWidths Then
             For Each Button As NewButton In Buttons
                 Button.Width = _ButtonWidth
-                Button.Font = New Font(Button.Font.FontFamily, _FontSize, FontStyle.Bold)
+                Dim ReplacedFont As Font = Button.Font
+                Button.Font = New Font(ReplacedFont.FontFamily, _FontSize, FontStyle.Bold)
+                ReplacedFont.Dispose()
             Next
         End If
     End Sub
