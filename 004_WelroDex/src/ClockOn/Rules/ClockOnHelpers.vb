@@ -469,9 +469,9 @@ Module ClockOnHelpers
                 ' match. The submitted flag is not checked here.
                 If Date.Compare(ResultWorkedDate.Date, WeekStartDate.Date) = 0 Then
 
-                    TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(SourceForm, modSession.Username, TimesheetType.ORIGINAL, WeekStartDate, WeekStartDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), Nothing, TS, ProduceCosts)
-
-                    Return TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(WeekStartDate, TS, False, Nothing)
+                    If TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(SourceForm, modSession.Username, TimesheetType.ORIGINAL, WeekStartDate, WeekStartDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), Nothing, TS, ProduceCosts) Then
+                        Return TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(WeekStartDate, TS, False, Nothing)
+                    End If
 
                 End If
 
