@@ -360,6 +360,7 @@ Module ClockPromptUtilities
                 Return OkToClock
             End If
         Else
+            IsClockedOn = IsWithinClockWindow(True, StaffCode, NowDate)
             If NowDate < PrevAttendEndDate Then
                 ClockDateTime = NowDate.AddDays(-1)
                 LocTime.Hour += 24
@@ -379,6 +380,7 @@ Module ClockPromptUtilities
                 If NowDate.Day <> NextAttendStartDate.Day Then
                     If NowDate > NextAttendStartDate.AddMinutes(-NextSpanMinutes / 2) Then
                         ClockDateTime = NowDate.AddDays(1)
+                        LocTime.Hour -= 24
                     End If
                 Else
                     If NowDate > NextAttendStartDate.AddMinutes(-NextSpanMinutes / 2) Then
@@ -468,6 +470,7 @@ Module ClockPromptUtilities
                         If ShowPrompt AndAlso MessageDialogs.MessageBoxCompat.ShowMessage(Nothing, MandatoryString, MsgBoxStyle.YesNo, Nothing) <> DialogResult.Yes Then Continue For
                         Dim fs1 As New frmSurveyAnswers(shownSurveys(i), StaffCode, UserName, False)
                         fs1.ShowDialog()
+                        fs1.Dispose()
                     End If
                 Case Survey.eWhentoShow.LastDailyClockOff, Survey.eWhentoShow.OnceOffClockOff, Survey.eWhentoShow.EveryClockOff
                     If ClockOn Then
@@ -478,6 +481,7 @@ Module ClockPromptUtilities
                         If ShowPrompt AndAlso MessageDialogs.MessageBoxCompat.ShowMessage(Nothing, MandatoryString, MsgBoxStyle.YesNo, Nothing) <> DialogResult.Yes Then Continue For
                         Dim fs1 As New frmSurveyAnswers(shownSurveys(i), StaffCode, UserName, False)
                         fs1.ShowDialog()
+                        fs1.Dispose()
                     End If
             End Select
 
