@@ -48,6 +48,7 @@ Friend Module RosterHelpers
         End If
 
         ' Selections are copied only on OK; otherwise both stay empty.
+        Try
         If SelectedTo.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
             SelectedRole = SelectedTo.SelectedRole
@@ -55,6 +56,9 @@ Friend Module RosterHelpers
             SelectedDepartment = SelectedTo.SelectedDepartment
 
         End If
+        Finally
+            SelectedTo.Dispose()
+        End Try
 
 DontWarn:
 
