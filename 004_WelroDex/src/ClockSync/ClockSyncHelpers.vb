@@ -6,13 +6,14 @@ Module ClockSyncHelpers
 
     Public CachedClockTimes As New ClockTimes
     Public SyncedClockTimes As ClockTimes
+    Private ReadOnly ClockTimesLock As New Object
 
     ''' <summary>
     ''' The time is recorded in both copies. The cached copy is saved before the synced copy is
     ''' touched. The purge then rewrites the synced file, so each call writes both files.
     ''' </summary>
     Public Sub RecordClockTime(FromForm As Form, DateValue As Date, StaffId As Long, Time As ClockTimes.ClockTime)
-        SyncLock CachedClockTimes
+        SyncLock ClockTimesLock
             Dim Entry As ClockTimes.Entry
 
             Dim Indx As Integer = StaffEntryLookup.EntryLookupModule.FindEntryIndex(CachedClockTimes.Days(DateValue), StaffId)
@@ -102,7 +103,7 @@ Module ClockSyncHelpers
     ''' on.
     ''' </summary>
     Public Sub SaveClockTimes(FromForm As Form)
-        SyncLock CachedClockTimes
+        SyncLock ClockTimesLock
             Dim ErrorMsg As String = ""
 
             If Not WelroDex._comodMain.WriteAPIObject(False, FromForm, IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".clock.times"), "ClockTimes.xml", CachedClockTimes, True, False, ErrorMsg, False) Then SendDiskSpaceNotification(False, False, ErrorMsg)
@@ -112,7 +113,7 @@ Module ClockSyncHelpers
     Public Sub LoadClockTimes(FromForm As Form)
         ' When the file is absent, the cache keeps its current contents and nothing is reported.
         If My.Computer.FileSystem.FileExists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & StringTable.StringTable.GetMessageText(629944)) Then
-            SyncLock CachedClockTimes
+            SyncLock ClockTimesLock
                 Dim ReadOk As Boolean = False
 
                 CachedClockTimes = WelroDex._comodMain.ReadAPIObject(Of ClockTimes)(False, FromForm, IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".clock.times"), "ClockTimes.xml", New ClockTimes, True, False, ReadOk, False, False)
@@ -150,7 +151,7 @@ Module ClockSyncHelpers
     ''' sync.
     ''' </summary>
     Public Sub SyncWeekClockTimes(FromForm As Form, Optional ReReadOnRewrite As Boolean = True, Optional IsUserClockTimes As Boolean = False)
-        SyncLock CachedClockTimes
+        SyncLock ClockTimesLock
             Dim FirstDate As Date? = Nothing
             Dim LastDate As Date? = Nothing
 
@@ -225,7 +226,7 @@ Module ClockSyncHelpers
     End Sub
 
     Public Sub PurgeOldClockDays(FromForm As Form)
-        SyncLock CachedClockTimes
+        SyncLock ClockTimesLock
             ' The window keeps yesterday and today. If today is day D, MinDate is D-1 and MaxDate
             ' is D+1, and MaxDate is excluded.
             Dim MinDate As Date = Now.Date.AddDays(-1).Date
@@ -251,7 +252,7 @@ Module ClockSyncHelpers
     End Sub
 
     Public Sub RefreshClockTimes(FromForm As Form, ReadFromServer As Boolean, Optional AllowPrompt As Boolean = True, Optional IsUserClockTimes As Boolean = False)
-        SyncLock CachedClockTimes
+        SyncLock ClockTimesLock
             If ReadFromServer Then
                 Dim CurrentDate As Date = Now.Date
                 Dim BaseTimes As ClockTimes = Nothing
