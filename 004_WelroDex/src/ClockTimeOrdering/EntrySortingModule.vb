@@ -5,8 +5,8 @@ Module EntrySortingModule
 
 
     ''' <summary>
-    ''' Sorts the entry's Times list in place; the sorter searches that same list when two times are
-    ''' equal.
+    ''' Sorts the entry's Times list in place; the sorter searches a copy of that list, taken before
+    ''' sorting, when two times are equal.
     ''' </summary>
     Public Sub SortTimes(ByRef TimeEntry As ObsaTo.Core.ClockTimes.Entry)
         TimeEntry.Times.Sort(New TimeSorter(TimeEntry))
@@ -19,9 +19,11 @@ Module EntrySortingModule
         Implements IComparer(Of ClockTime)
 
         Private mEntry As Entry
+        Private mTimes As System.Collections.Generic.List(Of ClockTime)
 
         Public Sub New(ByVal Entry As Entry)
             mEntry = Entry
+            mTimes = New System.Collections.Generic.List(Of ClockTime)(Entry.Times.Cast(Of ClockTime)())
         End Sub
 
         ''' <summary>
@@ -69,10 +71,10 @@ Module EntrySortingModule
         ''' </summary>
         Private Function IndexOf(ByVal x As ClockTime) As Integer
             Dim stMaxI As Integer
-            stMaxI = mEntry.Times.Count - 1
+            stMaxI = mTimes.Count - 1
             Dim i As Integer
             For i = 0 To stMaxI
-                If mEntry.Times(i).API_ID = x.API_ID Then
+                If mTimes(i).API_ID = x.API_ID Then
                     ''API ids match
                     Return i
                 End If
