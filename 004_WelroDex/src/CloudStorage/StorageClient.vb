@@ -178,13 +178,27 @@ readMore:
             Dim query As String = ""
 
             If parameters.Count > 0 Then
-                query = GetMessageText(23088) + parameters(0).Name + GetMessageText(33450) + parameters(0).Value
+                query = GetMessageText(23088) + System.Uri.EscapeDataString(parameters(0).Name) + GetMessageText(33450) + System.Uri.EscapeDataString(parameters(0).Value)
                 For i As Integer = 1 To parameters.Count - 1
-                    query = query + GetMessageText(30276) + parameters(i).Name + GetMessageText(33450) + parameters(i).Value
+                    query = query + GetMessageText(30276) + System.Uri.EscapeDataString(parameters(i).Name) + GetMessageText(33450) + System.Uri.EscapeDataString(parameters(i).Value)
                 Next
             End If
 
-            Return GetMessageText(15580) + _bucket + GetMessageText(243532) + EncodePath(key) + query
+            Return GetMessageText(15580) + _bucket + GetMessageText(243532) + EncodePath(key.Replace(GetMessageText(17466), GetMessageText(17368))) + query
+
+        End Function
+
+        Private Function IsLastRange(ByVal responseHeaders As System.Net.WebHeaderCollection, ByVal rangeEnd As Long) As Boolean
+
+            If responseHeaders Is Nothing Then Return False
+
+            Dim contentRange As String = responseHeaders("Content-Range")
+            If contentRange Is Nothing Then Return False
+
+            Dim total As Long
+            If Not Long.TryParse(contentRange.Substring(contentRange.LastIndexOf("/"c) + 1), total) Then Return False
+
+            Return rangeEnd + 1 >= total
 
         End Function
 
@@ -402,6 +416,8 @@ readMore:
 
                 Dim response As String = SendRequestText(enumRequestType.GET, "", New QueryParameter() {}, Nothing, errorMessage, parameters)
 
+                If errorMessage <> "" Then Return False
+
                 continuationToken = ""
                 isTruncated = False
 
@@ -520,7 +536,7 @@ readMore:
                     ' while the download is in progress.
                     Application.DoEvents()
 
-                    If chunk.Length < 1048576 Then Exit Do
+                    If chunk.Length < 1048576 OrElse IsLastRange(responseHeaders, rangeEnd) Then Exit Do
 
                     rangeStart = rangeEnd + 1
 
@@ -577,7 +593,7 @@ readChunk:
 
                 Application.DoEvents()
 
-                If chunk.Length >= 1048576 Then
+                If chunk.Length >= 1048576 AndAlso Not IsLastRange(responseHeaders, rangeEnd) Then
 
                     rangeStart = rangeEnd + 1
 
