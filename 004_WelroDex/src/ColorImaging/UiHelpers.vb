@@ -52,7 +52,7 @@ Module UiHelpers
     ''' returns Nothing and the flag helpers throw when called.
     ''' </summary>
     Private ControlState As System.Reflection.FieldInfo = GetType(Control).GetField("state", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
-    Private ToolStripMenuItemState As System.Reflection.FieldInfo = GetType(ToolStripMenuItem).GetField("state", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
+    Private ToolStripMenuItemState As System.Reflection.FieldInfo = GetType(ToolStripItem).GetField("state", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
 
     Public Function DesaturateColor(ByVal c As Color) As Color
         ' Greys have no hue, so they are returned unchanged rather than tinted red by the hue-0
@@ -217,7 +217,7 @@ Module UiHelpers
     End Function
 
     Public Sub EnableDoubleBuffering(ByVal p As Panel)
-        GetType(Panel).InvokeMember("SetStyle", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.SetProperty, Nothing, p, New Object() {True})
+        GetType(Panel).InvokeMember("SetStyle", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.InvokeMethod, Nothing, p, New Object() {ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True})
     End Sub
 End Module
 End Namespace
