@@ -119,7 +119,7 @@ Partial Module RosterHelpers
                             If siteWasUpdated Then
                                 ' After the swap case, SiteName "B" and SeparatePayrollForMainSite
                                 ' "M" give the bureau username "M".
-                                If settingsCopy.Sites(siteIndex).SeparatePayrollForMainSite <> settingsCopy.Sites(siteIndex).SiteName Then
+                                If settingsCopy.Sites(siteIndex).SeparatePayrollForMainSite <> "" AndAlso settingsCopy.Sites(siteIndex).SeparatePayrollForMainSite <> settingsCopy.Sites(siteIndex).SiteName Then
                                     Payroll_Bureau_Username = settingsCopy.Sites(siteIndex).SeparatePayrollForMainSite
                                 End If
                             End If
