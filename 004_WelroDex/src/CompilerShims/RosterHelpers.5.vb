@@ -154,7 +154,9 @@ Partial Module RosterHelpers
 
                 For Each Col In TableToCopy.Columns
 
-                    NewRow(Col.ColumnName) = Row(Col.ColumnName).ToString()
+                    If Not IsDBNull(Row(Col.ColumnName)) OrElse Table.Columns(Col.ColumnName).DataType Is GetType(String) Then
+                        NewRow(Col.ColumnName) = Row(Col.ColumnName).ToString()
+                    End If
 
                 Next
 
