@@ -442,7 +442,9 @@ Partial Module RosterHelpers
                                     sPayGroupBatch = WelroDex._comodFiles.GarviDex.Sites(siteIndex).PayGroupBatch
                                 Else
                                     siteIndex = IndexOfSite2(WelroDex._comodFiles.GarviDex.Sites, mainSiteName)
-                                    sPayGroupBatch = WelroDex._comodFiles.GarviDex.Sites(siteIndex).PayGroupBatch
+                                    If siteIndex >= 0 Then
+                                        sPayGroupBatch = WelroDex._comodFiles.GarviDex.Sites(siteIndex).PayGroupBatch
+                                    End If
                                 End If
                             End If
                         End If
