@@ -30,7 +30,7 @@ Partial Friend Module RosterHelpers
 
     Public Sub LoadSettings()
         Dim json As String = ""
-        Dim ManCacheFile As String = CStr(ToObject(1))
+        Dim ManCacheFile As String = BuildKey(1)
         Dim CacheFile As String = BuildKey(2)
 
         ' If only the compressed copy exists, it is unpacked first so the read below finds a plain
@@ -67,16 +67,18 @@ Partial Friend Module RosterHelpers
         End If
 
         If jsonstring <> "" Then
+            Dim blnWritten As Boolean = False
             Try
-                ' Write failures are swallowed, and compression below still runs against whatever
-                ' plain file exists.
+                ' Write failures are swallowed, and compression below runs only after a successful
+                ' write.
                 My.Computer.FileSystem.WriteAllText(ManCacheFile, jsonstring, False)
+                blnWritten = True
             Catch ex As Exception
             End Try
 
             ' Only a full sync compresses the plain file into the other copy and then deletes the
             ' plain file; Values reloads later by decompressing it in LoadSettings.
-            If blnwritingtodisk Then
+            If blnwritingtodisk AndAlso blnWritten Then
                 Try
                     ' The old compressed copy is removed first so CompressFile starts from no
                     ' existing file.
