@@ -20,8 +20,8 @@ Namespace DataGridPrinting
         Private pageHeaderFontColor As Color
         Private showPageNumbers As Boolean
 
-        Private Shared intCurrentRow As Integer
-        Private Shared intPageNumber As Integer
+        Private intCurrentRow As Integer
+        Private intPageNumber As Integer
         Private intPaperWidth As Integer
         Private intPaperHeight As Integer
         Private intLeftMargin As Integer
@@ -41,9 +41,8 @@ Namespace DataGridPrinting
 #Region "Constructor"
 
         ''' <summary>
-        ''' The constructor resets intPageNumber and intCurrentRow, which are Shared, so creating
-        ''' another GridPrinter2 restarts the paging of every instance, including one whose job is
-        ''' still printing.
+        ''' The constructor resets intPageNumber and intCurrentRow, which belong to this instance
+        ''' only.
         ''' </summary>
         Public Sub New(ByVal dgd As DataGridView, ByVal printdoc As Drawing.Printing.PrintDocument, _
                         ByVal centerOnPage As Boolean, ByVal printPageHeader As Boolean, ByVal pageHeaderString As String, _
@@ -58,8 +57,7 @@ Namespace DataGridPrinting
             Me.pageHeaderFontColor = pageHeaderFontColor
             Me.showPageNumbers = showPageNumbers
 
-            ' Page numbering restarts only here, so printing again with the same instance
-            ' continues the numbering from the last page.
+            ' Page numbering restarts here and again at the end of each print job.
             intPageNumber = 0
 
             rowHeights = New List(Of Single)
@@ -185,7 +183,7 @@ Namespace DataGridPrinting
                     For intIndex = 0 To dgdGrid.Columns.Count - 1
                         If dgdGrid.Columns(intIndex).Visible Then
                             pageWidth += columnWidths(intIndex)
-                            If pageWidth > maxPrintableWidth Then
+                            If pageWidth > maxPrintableWidth AndAlso intIndex > firstColumn Then
                                 ' The column that overflowed is removed from this page and starts
                                 ' the next one.
                                 pageWidth -= columnWidths(intIndex)
@@ -240,8 +238,9 @@ Namespace DataGridPrinting
                 pageNumberFormat.Alignment = StringAlignment.Far
                 pageNumberFont = New Font(StringTable.StringTable.GetMessageText(457846), 8.0F, FontStyle.Regular, GraphicsUnit.Point)
                 pageNumberRect = New RectangleF(intLeftMargin, sngCurrentY, CSng(intPaperWidth) - intRightMargin - intLeftMargin, g.MeasureString(pageNumberString, pageNumberFont).Height)
-                g.DrawString(pageNumberString, pageNumberFont, New SolidBrush(Color.Black), pageNumberRect, pageNumberFormat)
+                g.DrawString(pageNumberString, pageNumberFont, Brushes.Black, pageNumberRect, pageNumberFormat)
                 sngCurrentY += g.MeasureString(pageNumberString, pageNumberFont).Height
+                pageNumberFont.Dispose()
             End If
 
             ' Print the page header string
@@ -312,8 +311,8 @@ Namespace DataGridPrinting
                     cellRect = New RectangleF(sngCurrentX, sngCurrentY, colWidth, sngHeaderHeight)
                     g.DrawString(dgdGrid.Columns(intColumn).HeaderText, headerFont, foreBrush, cellRect, headerFormat)
 
-                    ' Header cells get a border unless the grid's RowHeadersBorderStyle is None.
-                    If dgdGrid.RowHeadersBorderStyle <> DataGridViewHeaderBorderStyle.None Then
+                    ' Header cells get a border unless the grid's ColumnHeadersBorderStyle is None.
+                    If dgdGrid.ColumnHeadersBorderStyle <> DataGridViewHeaderBorderStyle.None Then
                         g.DrawRectangle(gridPen, sngCurrentX, sngCurrentY, colWidth, sngHeaderHeight)
                     End If
 
@@ -410,11 +409,15 @@ Namespace DataGridPrinting
                     Next
 
                     sngCurrentY += rowHeights(intCurrentRow)
+                    foreBrush.Dispose()
+                    rowBrush.Dispose()
+                    alternateBrush.Dispose()
 
                     ' The page is full, continue on the next page
-                    If CInt(sngCurrentY) > intPaperHeight - intTopMargin - intBottomMargin Then
+                    If CInt(sngCurrentY) > intPaperHeight - intBottomMargin Then
                         intCurrentRow += 1
                         retValue = True
+                        gridPen.Dispose()
                         Return retValue
                     End If
                 End If
@@ -428,10 +431,12 @@ Namespace DataGridPrinting
             ' the job.
             If intCurrentPage = columnPages.Count Then
                 intCurrentPage = 0
+                intPageNumber = 0
                 retValue = False
             Else
                 retValue = True
             End If
+            gridPen.Dispose()
             Return retValue
         End Function
 
