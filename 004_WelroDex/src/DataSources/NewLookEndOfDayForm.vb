@@ -241,7 +241,7 @@ Namespace DataSources
         End Function
 
         Public Sub SetCostPerShiftChecked(ByVal value As Boolean)
-            MyBase.chkCostPerShift.Checked = _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS)
+            MyBase.chkCostPerShift.Checked = value AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS)
         End Sub
 
         ''' <summary>
