@@ -38,9 +38,11 @@ Partial Friend Class PrintOptionsForm
         ' no printer installed that work is done but no preview appears.
         If PrinterSettings.InstalledPrinters.Count = 0 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(LookupPrintValue(224988)), MsgBoxStyle.OkOnly, Nothing)
+            previewDialog.Dispose()
             Return
         End If
         previewDialog.ShowDialog(Me)
+        previewDialog.Dispose()
     End Sub
 
     Private Sub btnPageSetup_Click(sender As Object, e As EventArgs) Handles btnPageSetup.Click
@@ -190,7 +192,6 @@ Partial Friend Class PrintOptionsForm
         ' The print job is rebuilt from the newly chosen data, so HandlePrintPage always uses the
         ' latest selection.
         _printJob = New clPrint(_currentPrintData)
-        _isLandscape = _defaultLandscape
         DirectCast(GetFormState(Me), PrintDocument).DefaultPageSettings.Landscape = _isLandscape
         _previewDialog = New GoodPrintPreviewDialog()
     End Sub
