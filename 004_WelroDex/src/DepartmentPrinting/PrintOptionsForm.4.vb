@@ -146,7 +146,7 @@ Partial Friend Class PrintOptionsForm
         ElseIf radPrintShifts.Checked = True Then
 
             _keepPageBreaks = _defaultUseMargins
-            _currentPrintData = _comodMain.Clone(_altPrintData)
+            _currentPrintData = _comodMain.Clone(If(_altPrintData IsNot Nothing, _altPrintData, _defaultPrintData))
 
         Else
 
