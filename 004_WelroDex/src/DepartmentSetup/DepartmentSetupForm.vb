@@ -48,7 +48,7 @@ Friend Class DepartmentSetupForm
 
         Dim globalCopy As clGlobalSettings = _comodMain.Clone(Of clGlobalSettings)(_comodFiles.GlobalSettings)
 
-        Dim frm As New frmNewLookImportDepartmentsAndRoles(True, False, garviDexCopy, globalCopy.MYOB)
+        Using frm As New frmNewLookImportDepartmentsAndRoles(True, False, garviDexCopy, globalCopy.MYOB)
 
         ' Departments are reloaded only on OK, so a cancelled import leaves the list as it is.
         If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
@@ -56,6 +56,7 @@ Friend Class DepartmentSetupForm
             LoadDepartments()
 
         End If
+        End Using
 
     End Sub
 
