@@ -343,6 +343,8 @@ Module PayrollDatabaseFactory
                 If Not gblIsReportMYOB Then
                     WelroDex.MessageBox.modMessageBox.Show(Frm, StringTable.StringTable.GetMessageText(5122), StringTable.StringTable.GetMessageText(248468) & Site)
                 End If
+                Success = False
+                Return Success
             Else
                 CompanyFile = SettingsMYOB.CompanyFiles(intSiteFileIndex).CompanyFile
                 JobNumber = SettingsMYOB.CompanyFiles(intSiteFileIndex).JobNumber
