@@ -184,8 +184,8 @@ Friend Module RosterWebSync
                         AR = JSONUtils.JSON_Deserialise(Of RosterPage)(sPageResponse)
                         If AR IsNot Nothing Then
                             liMessages.AddRange(AR._records)
-                            For l = 0 To CW._fields.Count - 1
-                                If CW._fields(l)._name = StringTable.StringTable.GetMessageText(278060) AndAlso CW._fields(l)._value.Contains(StringTable.StringTable.GetMessageText(277690) & CStr(nPage + 1)) Then
+                            For l = 0 To If(AR._fields IsNot Nothing, AR._fields.Count - 1, -1)
+                                If AR._fields(l)._name = StringTable.StringTable.GetMessageText(278060) AndAlso AR._fields(l)._value.Contains(StringTable.StringTable.GetMessageText(277690) & CStr(nPage + 1)) Then
                                     bMorePages = True
                                     Exit For
                                 End If
