@@ -207,7 +207,7 @@ Partial Friend Class EndOfDayTimesheetForm
     End Function
 
     Public Sub SetCostPerShiftChecked(ByVal value As Boolean)
-        MyBase.chkCostPerShift.Checked = WelroDex._comodFiles.Access.Allowed(WelroDex.enumUserPerm.SEE_FINANCIALS)
+        MyBase.chkCostPerShift.Checked = value AndAlso WelroDex._comodFiles.Access.Allowed(WelroDex.enumUserPerm.SEE_FINANCIALS)
     End Sub
 
     ''' <summary>
