@@ -12,6 +12,7 @@ Module FocusHighlighter
             End If
             AddHandler Items(Index).Enter, AddressOf OnControlEnter
             AddHandler Items(Index).Leave, AddressOf OnControlLeave
+            AddHandler Items(Index).HandleDestroyed, AddressOf OnControlHandleDestroyed
         Next
     End Sub
 
@@ -35,6 +36,10 @@ Module FocusHighlighter
             End If
         Catch ex As Exception
         End Try
+    End Sub
+
+    Private Sub OnControlHandleDestroyed(sender As Object, e As EventArgs)
+        lastAlteredControlsbackgroundColors.Remove(DirectCast(sender, Control).Handle.ToString)
     End Sub
 
     Friend Function CreateHighlightColor() As Color
