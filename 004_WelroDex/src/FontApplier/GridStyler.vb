@@ -114,11 +114,14 @@ Namespace FontApplier
             Dim colWidth As Single
             Dim newWidth As Single
             Dim col, row, prevCol As Integer
+            Dim boldFonts As New List(Of Font)
             grid.VisualStyle = VisualStyle.Custom
             grid.ResetVisualStyle()
             ' minHeight is fixed once from the requested size and acts as the floor for every
             ' retry.
-            minHeight = ScaleForScreen(owner, New Font(grid.Font.FontFamily, fontSize).Height)
+            Using heightFont As New Font(grid.Font.FontFamily, fontSize)
+                minHeight = ScaleForScreen(owner, heightFont.Height)
+            End Using
             sizedFont = New Font(grid.Font.FontFamily, fontSize)
             grid.Font = ApplyFontStyle(sizedFont, FontStyle.Regular)
             rowHeight = minHeight
@@ -139,6 +142,13 @@ FitAgain:
                     .Styles.Fixed.Font = New Font(.Font, FontStyle.Bold)
                     .Styles(StringTable.StringTable.GetMessageText(35868)).Font = New Font(.Font, FontStyle.Bold)
                     .Styles(StringTable.StringTable.GetMessageText(35890)).Font = New Font(.Font, FontStyle.Bold)
+                    For Each oldFont As Font In boldFonts
+                        oldFont.Dispose()
+                    Next
+                    boldFonts.Clear()
+                    boldFonts.Add(.Styles.Fixed.Font)
+                    boldFonts.Add(.Styles(StringTable.StringTable.GetMessageText(35868)).Font)
+                    boldFonts.Add(.Styles(StringTable.StringTable.GetMessageText(35890)).Font)
                     .AutoSizeCols()
                     .AutoSizeRows()
                     Application.DoEvents()
