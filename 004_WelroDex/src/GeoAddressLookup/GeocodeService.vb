@@ -438,15 +438,15 @@ Namespace GeoAddressLookup
                 upper.Longitude = CStr(-44)
 
                 Dim inside As Boolean
-                ' The latitude argument must lie in 114..156 and the longitude argument in
-                ' -44..-10, both ends inclusive, as filled in above. For example (120, -30) gives
-                ' True and (120, -5) gives False. NaN fails every comparison and gives False.
-                If latitude < CDbl(lower.Latitude) Then
+                ' The longitude argument must lie in 114..156 and the latitude argument in
+                ' -44..-10, both ends inclusive, as filled in above. For example (-30, 120) gives
+                ' True and (-5, 120) gives False. NaN fails every comparison and gives False.
+                If longitude < CDbl(lower.Latitude) Then
                     inside = False
-                ElseIf latitude <= CDbl(upper.Latitude) Then
-                    If longitude > CDbl(lower.Longitude) Then
+                ElseIf longitude <= CDbl(upper.Latitude) Then
+                    If latitude > CDbl(lower.Longitude) Then
                         inside = False
-                    ElseIf longitude >= CDbl(upper.Longitude) Then
+                    ElseIf latitude >= CDbl(upper.Longitude) Then
                         inside = True
                     Else
                         inside = False
@@ -733,7 +733,7 @@ Namespace GeoAddressLookup
 
                     Try
                         Dim client As New WebClient()
-                        Dim url As String = searchUrl.Replace(StringTable.StringTable.GetMessageText(1056668), serviceKey).Replace(StringTable.StringTable.GetMessageText(1056684), address)
+                        Dim url As String = searchUrl.Replace(StringTable.StringTable.GetMessageText(1056668), serviceKey).Replace(StringTable.StringTable.GetMessageText(1056684), Uri.EscapeDataString(address))
                         client.Headers.Add(HttpRequestHeader.ContentType, StringTable.StringTable.GetMessageText(15960))
                         Dim response As Object = WelroDex.JSONUtils.JSON_DeserialiseObject(client.DownloadString(New Uri(url)))
                         ' Only the first match is used. An empty result list throws, and the
