@@ -150,7 +150,7 @@ Friend Class GridPrinter2
                     Width = Width + Me.m_ColsWidths(c)
                     ' A single column wider than the page still starts its own area and is printed
                     ' overflowing.
-                    If Width > pageArea Then
+                    If Width > pageArea AndAlso c <> oc Then
                         Width = Width - Me.m_ColsWidths(c)
                         Me.m_Areas.Add(New Integer() {oc, yc})
                         Me.m_AreaWidths.Add(Width)
@@ -198,8 +198,9 @@ Friend Class GridPrinter2
             fntPage = New Font(CStr(StringTable.StringTable.GetMessageText(457846)), 8.0F, FontStyle.Regular, GraphicsUnit.Point)
             sz = g.MeasureString(xString, fntPage)
             rPage = New RectangleF(Me.m_MarginLeft, Me.m_YPos, m_PageWidth - m_MarginRight - m_MarginLeft, sz.Height)
-            g.DrawString(xString, fntPage, New SolidBrush(Color.Black), rPage, sfPage)
+            g.DrawString(xString, fntPage, Brushes.Black, rPage, sfPage)
             sz = g.MeasureString(xString, fntPage)
+            fntPage.Dispose()
             Me.m_YPos = Me.m_YPos + sz.Height
         End If
 
@@ -215,7 +216,9 @@ Friend Class GridPrinter2
             End If
             sz = g.MeasureString(Me.m_PrnText, Me.m_PrnFont)
             rt = New RectangleF(Me.m_MarginLeft, Me.m_YPos, m_PageWidth - m_MarginRight - m_MarginLeft, sz.Height)
-            g.DrawString(Me.m_PrnText, Me.m_PrnFont, New SolidBrush(Me.m_PrnColor), rt, sfText)
+            Using textBrush As New SolidBrush(Me.m_PrnColor)
+                g.DrawString(Me.m_PrnText, Me.m_PrnFont, textBrush, rt, sfText)
+            End Using
             sz = g.MeasureString(Me.m_PrnText, Me.m_PrnFont)
             Me.m_YPos = Me.m_YPos + sz.Height
         End If
@@ -279,6 +282,7 @@ Friend Class GridPrinter2
         Next
 
         Me.m_YPos = Me.m_YPos + m_HeaderHeight
+        ForeB.Dispose() : BackB.Dispose() : PenB.Dispose()
     End Sub
 
     Private Function DrawRows(ByVal g As Graphics) As Boolean
@@ -364,14 +368,17 @@ Friend Class GridPrinter2
                 Next
 
                 Me.m_YPos = Me.m_YPos + m_RowsHeights.Item(m_CurrentRow)
+                ForeB.Dispose() : BackB.Dispose() : BackB2.Dispose()
                 ' Fin de página
                 If CInt(Me.m_YPos) > m_PageHeight - m_MarginTop - m_MarginBottom Then
                     m_CurrentRow = m_CurrentRow + 1
+                    PenB.Dispose()
                     Return True
                 End If
             End If
             m_CurrentRow = m_CurrentRow + 1
         Loop
+        PenB.Dispose()
 
         ' Pasamos a la siguiente área de columnas
         m_CurrentRow = 0
