@@ -18,7 +18,7 @@ Module GridRowHelper
             If Not r.IsNode Then             'exclude group rows
                 If r.Visible OrElse bInclInvisible Then
                     Dim v As String = r.Item(sCol)
-                    If Not MatchCase Then v = v.ToUpper
+                    If Not MatchCase AndAlso v IsNot Nothing Then v = v.ToUpper
                     If iLen > 0 Then v = Left(v, If(iLen >= Len(v), Len(v), iLen))
                     If sSearchForU = v Then FindRowsByValue.Add(r)
                 End If
