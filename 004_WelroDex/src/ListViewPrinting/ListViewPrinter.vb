@@ -17,10 +17,20 @@ Namespace ListViewPrinting
             Dim preview As New PrintPreviewDialog()
             Dim document As New PrintDocument()
             document.DefaultPageSettings.Landscape = True
+            If ReportTitle <> "" Then document.DocumentName = ReportTitle
             AddHandler document.PrintPage, AddressOf Document_PrintPage
 
-            preview.Document = document
-            preview.ShowDialog()
+            Try
+                If WithPreview Then
+                    preview.Document = document
+                    preview.ShowDialog()
+                Else
+                    document.Print()
+                End If
+            Finally
+                preview.Dispose()
+                document.Dispose()
+            End Try
         End Sub
 
 
