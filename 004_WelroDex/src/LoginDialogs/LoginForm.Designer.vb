@@ -204,7 +204,7 @@ Partial Class LoginForm
         '
         Me.NewLabel3.AutoSize = True
         Me.NewLabel3.Font = New System.Drawing.Font("Calibri", 9.749999!, System.Drawing.FontStyle.Bold)
-        Me.NewLabel3.Location = New System.Drawing.Point(62, 111)
+        Me.NewLabel3.Location = New System.Drawing.Point(62, 159)
         Me.NewLabel3.Name = "NewLabel3"
         Me.NewLabel3.Size = New System.Drawing.Size(78, 18)
         Me.NewLabel3.TabIndex = 62
@@ -214,7 +214,7 @@ Partial Class LoginForm
         '
         Me.NewlblUsername.AutoSize = True
         Me.NewlblUsername.Font = New System.Drawing.Font("Calibri", 9.749999!, System.Drawing.FontStyle.Bold)
-        Me.NewlblUsername.Location = New System.Drawing.Point(64, 159)
+        Me.NewlblUsername.Location = New System.Drawing.Point(64, 111)
         Me.NewlblUsername.Name = "NewlblUsername"
         Me.NewlblUsername.Size = New System.Drawing.Size(76, 18)
         Me.NewlblUsername.TabIndex = 63
