@@ -307,7 +307,7 @@ Namespace LoginDialogs2
                         End If
                     Else
                         If Not _allowSiteSwitch OrElse Not _comodFiles.Access.MainSiteIsAvailable() Then
-                            If vlSites.Count > 0 Then
+                            If vlSites.Count > 0 AndAlso vlSites(0).Index <> -1 Then
                                 _siteSelected = True
                                 _selectedSite = _comodMain.Clone(Of clAccess.Site)(_comodFiles.Access.Sites(vlSites(0).Index))
                             End If
@@ -424,6 +424,7 @@ Namespace LoginDialogs2
                 cboUsername.Text = frm.retDisplayName
                 txtPassword.Focus()
             End If
+            frm.Dispose()
         End Sub
 
         Private Sub cboAction_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboAction.SelectedIndexChanged
