@@ -11,7 +11,7 @@ Module OnboardingEmailHelper
         Else
             SiteName = WelroDex._comodFiles.GarviDex.Sites(0).FullSiteName
         End If
-        Return "Relieving" & SiteName
+        Return SiteName
     End Function
 
     ''' <summary>
@@ -113,7 +113,7 @@ Module OnboardingEmailHelper
             Dim CP_stname As String = SiteFullName
             Dim STaff_Det As String = ReplaceEmailTokens(ParentForm, OnBoarding, StaffDets, True, "")
             ' Site_Contacts must hold at least one contact, or this index throws.
-            Dim Site_Contact_nam As String = OnBoarding.Site_Contacts(0).Contactname
+            Dim Site_Contact_nam As String = OnBoarding.Site_Contacts(0).ContactEmail
             ' Each Replace works on the output of the previous one. A value inserted earlier in
             ' the chain is also scanned for the later tokens.
             OnBoarding_Replace = PayrollEmailHtml.Replace("{CP_CONTACT_NAME}", CP_nam).Replace("{STAFF_NAME}", STaff_nam).Replace("{newstaffsite}", CP_stname).Replace("{STAFF_INFO}", STaff_Det).Replace("{CP_CONTACT_EMAIL}", Site_Contact_nam)
@@ -259,7 +259,7 @@ Module OnboardingEmailHelper
             ' part of the staff details.
             Dim StartPos As Integer = InStr(UpperText, StringTable.StringTable.GetMessageText(463170), CompareMethod.Binary) + Len(StringTable.StringTable.GetMessageText(463170))
             Dim EndPos As Integer = InStr(UpperText, StringTable.StringTable.GetMessageText(463186), CompareMethod.Binary) + Len(StringTable.StringTable.GetMessageText(463186))
-            OnBoarding_Replace = Mid(OnBoarding_Replace, StartPos, EndPos)
+            OnBoarding_Replace = Mid(OnBoarding_Replace, StartPos, EndPos - StartPos)
         End If
 
         Return OnBoarding_Replace
