@@ -34,6 +34,9 @@ Namespace MessageDialogs
             If (Style And MsgBoxStyle.Critical) = MsgBoxStyle.Critical Then
                 icon = MessageBoxIcon.Exclamation
             End If
+            If (Style And MsgBoxStyle.Exclamation) = MsgBoxStyle.Critical Then
+                icon = MessageBoxIcon.Error
+            End If
             If (Style And MsgBoxStyle.Exclamation) = MsgBoxStyle.Question Then
                 icon = MessageBoxIcon.Question
             End If
