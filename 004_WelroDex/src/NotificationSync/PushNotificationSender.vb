@@ -181,7 +181,7 @@ Module PushNotificationSender
                         d = Nothing
                     End If
                 Catch exn As Exception
-
+                    ErrMsg = exn.Message
                 End Try
             Next
 
@@ -360,7 +360,7 @@ Module PushNotificationSender
         Dim ret As Boolean
 
         With pn
-            .Action = WelroDex.PushNotifications.UpdateActions.Update
+            .Action = Action
             .Body = Message
             .Title = Title
             .SiteCode = pin
