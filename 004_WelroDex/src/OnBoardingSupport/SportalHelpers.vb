@@ -124,7 +124,7 @@ Partial Friend Module SportalHelpers
         If UpperCase Then
             Chars = GetMessageText(485900)
         End If
-        Dim randNum As New System.Security.Cryptography.RNGCryptoServiceProvider()
+        Using randNum As New System.Security.Cryptography.RNGCryptoServiceProvider()
         Dim sb As New System.Text.StringBuilder()
         Dim ltr As Int32
         Dim RandValue As Int32
@@ -139,6 +139,7 @@ Partial Friend Module SportalHelpers
             sb.Append(Chars.Substring(RandValue, 1))
         Next
         Return sb.ToString()
+        End Using
     End Function
     ''' <summary>
     ''' Which onboarding records a staff lookup reads: all of them, or only those by status, or
