@@ -399,7 +399,7 @@ Friend Class PayrollExportForm
                 If sendForm.retMessagesSent >= 1 Then
                     If payrollSettings.PayrollFormat = enmPayrollFormat.MICROSOFT_NAV Then
                         Try
-                            My.Computer.FileSystem.RenameFile(timesheetFile, timesheetFile.Substring(timesheetFile.Length - 4, timesheetFile.Length) & StringTable.StringTable.GetMessageText(139070))
+                            My.Computer.FileSystem.RenameFile(timesheetFile, fileName.Substring(0, fileName.Length - 4) & StringTable.StringTable.GetMessageText(139070))
                         Catch ex As Exception
                         End Try
                     Else
