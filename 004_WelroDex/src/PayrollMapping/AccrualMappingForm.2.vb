@@ -173,10 +173,11 @@ Partial Friend Class AccrualMappingForm
 
                 For SelAccrudx As Integer = 0 To _globalSettings.MYOB.AccrualMappings.Count - 1
 
-                    ' A saved mapping must match the batch only when both batch flags are on.
-                    ' Otherwise the first mapping with that accrual name wins, whatever its batch.
-                    If _comodFiles.GarviDex.UsePayGroupBatches AndAlso _comodFiles.GarviDex.MYOBByBatch Then
-                        If _globalSettings.MYOB.AccrualMappings(SelAccrudx).Batch = AccrualName AndAlso _globalSettings.MYOB.AccrualMappings(SelAccrudx).AccrualName = AllAccruals(AccrualIndx) Then
+                    ' A saved mapping must match the site (_batchFilter) in site mode, or the batch when
+                    ' both batch flags are on, as RebuildAccrualMappings keys them. Otherwise the first
+                    ' mapping with that accrual name wins, whatever its batch.
+                    If (_comodFiles.GarviDex.UsePayGroupBatches AndAlso _comodFiles.GarviDex.MYOBByBatch) OrElse _comodFiles.GarviDex.MYOBBySite Then
+                        If _globalSettings.MYOB.AccrualMappings(SelAccrudx).Batch = If(_comodFiles.GarviDex.MYOBBySite, _batchFilter, AccrualName) AndAlso _globalSettings.MYOB.AccrualMappings(SelAccrudx).AccrualName = AllAccruals(AccrualIndx) Then
                             MatchingMapping = SelAccrudx
                             Exit For
                         End If
