@@ -18,9 +18,11 @@ Namespace PayrollMapping
             Next
 
             ' Any result other than OK leaves the grid and the batch selection as they were.
-            If New frmAccrualImportLayout(IsDirty, CType(CInt(cmbPayrollFormat.SelectedValue), modEnums.enmPayrollFormat), _globalSettings, cmbBatches.Text, accrualNames).ShowDialog() <> DialogResult.OK Then
-                Return
-            End If
+            Using dlgImportLayout As New frmAccrualImportLayout(IsDirty, CType(CInt(cmbPayrollFormat.SelectedValue), modEnums.enmPayrollFormat), _globalSettings, cmbBatches.Text, accrualNames)
+                If dlgImportLayout.ShowDialog() <> DialogResult.OK Then
+                    Return
+                End If
+            End Using
 
             ' The loop does not stop at the first match. Each matching mapping clears and refills
             ' the grid, so the last one wins. With two mappings for the same batch and format, the
@@ -28,7 +30,7 @@ Namespace PayrollMapping
             For mappingIndex As Integer = 0 To _fileMappings.Count - 1
                 Dim mapping As clsGenericAccrImport.clsFileMapping = _fileMappings(mappingIndex)
                 If mapping.PayGroupBatch = cmbBatches.Text Then
-                    If mapping.ProfileName = cmbPayrollFormat.SelectedValue.ToString() Then
+                    If mapping.ProfileName = CStr(cmbPayrollFormat.Text) Then
                         ' Cuts the grid back to its fixed header row before refilling it. If no
                         ' mapping matches, the grid keeps its rows.
                         fgrdAccmap.Rows.Count = 1
@@ -63,6 +65,7 @@ Namespace PayrollMapping
             picLogo.BackColor = Color.Transparent
             frmSplash.Controls.Add(picLogo)
             frmSplash.ShowDialog()
+            frmSplash.Dispose()
         End Sub
 
         Private Sub RemoveAccrualMapping(sender As Object, e As EventArgs)
@@ -191,6 +194,7 @@ Namespace PayrollMapping
             Helpers2.SkinModule.SkinFormAndFitScreen(frmSites, True)
             frmSites.StartPosition = FormStartPosition.CenterScreen
             frmSites.ShowDialog()
+            frmSites.Dispose()
         End Sub
     End Class
 End Namespace
