@@ -38,8 +38,7 @@ Partial Friend Class AccrualMappingForm
             ' and format.
             For x As Integer = _fileMappings.Count - 1 To 0 Step -1
                 If _fileMappings(x).PayGroupBatch = PayGroupBatch Then
-                    ' The match uses the format's display text, while the schema load uses its
-                    ' selected value.
+                    ' The match uses the format's display text, its name, which is what ProfileName holds.
                     If _fileMappings(x).ProfileName = cmbPayrollFormat.Text Then
                         'remove the entry for that payroll file schema and batch
                         _fileMappings.RemoveAt(x)
