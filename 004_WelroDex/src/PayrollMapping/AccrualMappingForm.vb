@@ -98,9 +98,9 @@ Partial Friend Class AccrualMappingForm
 
         Dim ProfileNames As Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, WelroDex.modEnums.enmPayrollFormat)) = New Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, WelroDex.modEnums.enmPayrollFormat))
 
-        ' CStr on an enum gives its number, not its name, so a format whose value is 3 is keyed
-        ' "3"; layout entries added below are keyed by name instead.
-        Dim ProfileName As String = CStr(Me._payrollFormat)
+        ' ToString on an enum gives its name, so the current format is keyed by name, as are the
+        ' layout entries added below.
+        Dim ProfileName As String = Me._payrollFormat.ToString
 
         ProfileNames.Add(New KeyValuePair(Of String, enmPayrollFormat)(ProfileName, Me._payrollFormat))
 
@@ -128,7 +128,7 @@ Partial Friend Class AccrualMappingForm
         End If
 
         ' Clearing the source and members first lets a repeat call rebind the new list. With empty
-        ' members the combo shows each pair's ToString, such as "[3, Format]".
+        ' members the combo shows each pair's ToString, such as "[Format, Format]".
         Me.cmbPayrollFormat.DataSource = Nothing
         Me.cmbPayrollFormat.DisplayMember = ""
         Me.cmbPayrollFormat.ValueMember = ""
