@@ -42,9 +42,9 @@ Namespace PayrollPrinting
             pnlsepdepts = DirectCast(oldControl, Panel)
 
             oldControl = pnldepts
-            newControl = nlpnldepts
+            newControl = DepartmentsPanel
             ControlHelpers.ReplaceControl(oldControl, newControl)
-            nlpnldepts = DirectCast(newControl, Panel)
+            DepartmentsPanel = DirectCast(newControl, Panel)
             pnldepts = DirectCast(oldControl, Panel)
 
             oldControl = pnlFilters
