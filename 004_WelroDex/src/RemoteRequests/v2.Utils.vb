@@ -96,6 +96,10 @@ Friend Module RequestHelper
         Catch ex As Exception
             errorText = ex.ToString
             result = False
+        Finally
+            If response IsNot Nothing Then
+                response.Close()
+            End If
         End Try
 
         If Not result Then
@@ -162,9 +166,12 @@ Friend Module RequestHelper
             req.Headers.Add(StringTable.StringTable.GetMessageText(98054) + signature)
             req.ContentLength = bodyBytes.Length
             Dim requestStream As System.IO.Stream = req.GetRequestStream
-            requestStream.Write(bodyBytes, 0, bodyBytes.Length)
-            requestStream.Close()
-            Dim tr As WebResponse = req.GetResponse
+            Try
+                requestStream.Write(bodyBytes, 0, bodyBytes.Length)
+            Finally
+                requestStream.Close()
+            End Try
+            Using tr As WebResponse = req.GetResponse
             Console.WriteLine(CType(tr, HttpWebResponse).StatusDescription)
             Dim myStream As System.IO.Stream = Nothing
 
@@ -247,10 +254,12 @@ Friend Module RequestHelper
                 End Select
             Catch ex As Exception
                 errorText = ex.ToString
+                Return False
             End Try
 
             result = CType(tr, HttpWebResponse).StatusCode = HttpStatusCode.OK
             tr.Close()
+            End Using
 
         Catch ex As Exception
             Return False
