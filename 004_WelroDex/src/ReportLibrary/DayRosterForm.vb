@@ -224,7 +224,7 @@ Friend Class DayRosterForm
         Dim i0Days As Integer, chkDaySelector As CheckBox
         For i0Days = 0 To 13
             chkDaySelector = DirectCast(grpDays.Controls("chkDay_" + CType(i0Days, String)), CheckBox)
-            chkDaySelector.Checked = blnValue
+            chkDaySelector.Checked = blnValue AndAlso (_comodFiles.GarviDex.FortnightlyRoster OrElse i0Days <= 6)
 
             ' This runs after the Checked assignment, so Select All never ticks a day the parent
             ' form has confirmed.
