@@ -329,6 +329,7 @@ Namespace RosterComparisons
             If cX.FortnightlyRoster Then lastStartingDay = 13
             Dim iWeek As Integer = 1
             For IDay As Integer = 0 To lastStartingDay
+                If IDay = 7 Then iWeek = 2
                 Dim rDay As ObsaTo.Core.Roster.Day = Roster.Days(Roster.StartDate.AddDays(IDay))
                 For iStaffIndex As Integer = 0 To rDay.Shifts.Count - 1
                     Dim shift = rDay.Shifts(iStaffIndex)
@@ -400,11 +401,14 @@ Namespace RosterComparisons
 
             ' Single quotes in sStaff are doubled for the SQL literal, and Nothing becomes "".
             sql = StringTable.StringTable.GetMessageText(244924) & If(sStaff, "").Replace("'", "''") & StringTable.StringTable.GetMessageText(32296)
-            ' Static keeps the table from the first call, loaded with that call's sStaff, for the
-            ' life of the process. Later calls only filter it, and it is reloaded only while it is
-            ' still Nothing.
+            ' Static keeps the table loaded for the last sStaff. It is reloaded when sStaff changes
+            ' or while it is still Nothing.
             Static rp As DataTable = Get_SportalTable(sql)
-            If rp Is Nothing Then rp = Get_SportalTable(sql)
+            Static rpSql As String = sql
+            If rp Is Nothing OrElse rpSql <> sql Then
+                rp = Get_SportalTable(sql)
+                rpSql = sql
+            End If
 
             Dim tFilter As String = StringTable.StringTable.GetMessageText(245064) & u.Squote(u.EscapeSql(Item.StaffCode))
             tFilter = tFilter & StringTable.StringTable.GetMessageText(245106) & u.Squote(Item.StartDate.ToString(StringTable.StringTable.GetMessageText(12760)))
