@@ -48,6 +48,7 @@ Partial Module RosterHelpers
         ElseIf App.RosterHelpers.RosterType = modEnums.enumRosterType.ROTATING_ROSTER Then
             FirstLabel = StringTable.StringTable.GetMessageText(991586)
             SecondLabel = StringTable.StringTable.GetMessageText(991522)
+            ThirdLabel = StringTable.StringTable.GetMessageText(991542)
             FallbackLabel = StringTable.StringTable.GetMessageText(991646)
         End If
 
@@ -86,13 +87,13 @@ Partial Module RosterHelpers
         ShowFortnightOption = _comodFiles.GarviDex.FortnightlyRoster
         ShowFortnightOption2 = _comodFiles.GarviDex.FortnightlyRoster
 
-        ' Any confirmed day hides both fortnight options, but only a confirmed day from 8 to 13
+        ' Any confirmed day hides both fortnight options, but only a confirmed day from 7 to 13
         ' hides the week 2 option. The loop always reads days 0 to 13, so DayIsConfirmed must
         ' accept those indexes. On a weekly roster all three flags start False, so the loop
         ' changes nothing there.
         For DayCounter = 0 To 13
             If Submitted.DayIsConfirmed(DayCounter) = True Then
-                If DayCounter > 7 Then
+                If DayCounter >= 7 Then
                     ShowWeek2Option = False
                 End If
                 ShowFortnightOption = False
@@ -433,7 +434,7 @@ ByVal Roster_2_1 As ObsaTo.Core.Roster) As Boolean
         False)
 
         '========== ADD ACCRUALS ==========
-        modAccruals.AddAccruedAmountsInTimesheet(AccrualsAtStartOfRoster, PayGroups, App.RosterHelpers.CurrentStaff, DocSubmitted, App.RosterHelpers.RosterDate, If(_comodFiles.GarviDex.FortnightlyRoster = True, 13, 7), AddAccruals, SumOfAccruals, Nothing)
+        modAccruals.AddAccruedAmountsInTimesheet(AccrualsAtStartOfRoster, PayGroups, App.RosterHelpers.CurrentStaff, DocSubmitted, App.RosterHelpers.RosterDate, If(_comodFiles.GarviDex.FortnightlyRoster = True, 13, 6), AddAccruals, SumOfAccruals, Nothing)
 
         StartupHelpers.StartupTasks.RunStartupTask()
 
