@@ -38,10 +38,10 @@ Partial Friend Class CopyRosterForm
 
         ' Indices 0 to 13 span both weeks of a fortnight. Any confirmed day disables Copy Week 2
         ' to Week 1 and Swap Weeks. Copy this Week to Week 2 is disabled only by a confirmed index
-        ' above 7.
+        ' of 7 or above.
         For i = 0 To 13
             If clsSubmitted.DayIsConfirmed(i) Then
-                If i > 7 Then
+                If i >= 7 Then
                     btnCopyWeek1Week2.Enabled = False
                 End If
 
@@ -60,6 +60,7 @@ Partial Friend Class CopyRosterForm
         ' False copies from a different week.
         Dim CopyDiffDay As DayRosterForm = New DayRosterForm(Me, False, False, False, mListOfDates, clsSubmitted, Nothing)
         CopyDiffDay.ShowDialog(Me)
+        CopyDiffDay.Dispose()
     End Sub
     ''' <summary>
     ''' Called back by the day picker. It passes the pick to the roster view and then closes this
@@ -74,11 +75,13 @@ Partial Friend Class CopyRosterForm
     Private Sub btnCopyThis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopyThis.Click
         Dim frmCopyDay As DayPickerForm = New DayPickerForm(Me, mintCopyDayIndex, mListOfDates, mboolFirstRosterTab)
         frmCopyDay.ShowDialog(Me)
+        frmCopyDay.Dispose()
     End Sub
 
     Private Sub btnCopyRotating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopyRotating.Click
         Dim frmCopyRotating As DayRosterForm = New DayRosterForm(Me, True, False, False, mListOfDates, clsSubmitted, Nothing)
         frmCopyRotating.ShowDialog(Me)
+        frmCopyRotating.Dispose()
     End Sub
 
     ''' <summary>
@@ -95,6 +98,7 @@ Partial Friend Class CopyRosterForm
     Private Sub btnCopyTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopyTemplate.Click
         Dim frmCopyTemplate As DayRosterForm = New DayRosterForm(Me, False, True, False, mListOfDates, clsSubmitted, Nothing)
         frmCopyTemplate.ShowDialog(Me)
+        frmCopyTemplate.Dispose()
     End Sub
     Private Sub btnCopyWeek1Week2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopyWeek1Week2.Click
         ' DefaultButton2 makes Cancel the default, so pressing Enter does not copy. Only a Cancel
