@@ -43,6 +43,7 @@ Module RosterLoader
         query = "select BreakName,BreakID, StartDateTime, EndDateTime, Reason, EmployeeID, Breaks.CompanyID FROM Breaks " & " Join JobAssignments on Breaks.JobAssignmentID = JobAssignments.ID"
         Dim breaks As DataTable
 
+        Try
         ' Only the first result table is read.
         breaks = util.GetDataSet(frm, query, con, False).Tables(0)
 
@@ -72,18 +73,21 @@ Module RosterLoader
             bbreak.Column4 = breaks.Rows(i).Item(4).ToString
             bbreak.Column5 = breaks.Rows(i).Item(5).ToString
             bbreak.Column6 = breaks.Rows(i).Item(6).ToString
-            bbreak.Column7 = breaks.Rows(i).Item(7).ToString
+            If breaks.Columns.Count > 7 Then bbreak.Column7 = breaks.Rows(i).Item(7).ToString
 
-            bbreak.Column8 = breaks.Rows(i).Item(8).ToString
-            bbreak.Column9 = breaks.Rows(i).Item(9).ToString
+            If breaks.Columns.Count > 8 Then bbreak.Column8 = breaks.Rows(i).Item(8).ToString
+            If breaks.Columns.Count > 9 Then bbreak.Column9 = breaks.Rows(i).Item(9).ToString
 
             retbreak.Add(bbreak)
 
         Next
 
+        Finally
         If con.State = ConnectionState.Open Then
             con.Close()
         End If
+        con.Dispose()
+        End Try
 
         LoadRosterEntries = True
 
