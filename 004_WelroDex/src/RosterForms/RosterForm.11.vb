@@ -192,7 +192,7 @@ Namespace RosterForms
                 Dim exceeded As Boolean = False
                 For index As Integer = 0 To departmentVariances.Count - 1
                     If departmentVariances(index).Variance > 0 Then
-                        message &= If(Access.Allowed(enumUserPerm.SEE_FINANCIALS), departmentVariances(index).DepartmentName & CStr(LoadResourceString(4824)), departmentVariances(index).DepartmentName & StringTable.StringTable.GetMessageText(25846) & CStr(departmentVariances(index).Variance) & StringTable.StringTable.GetMessageText(4824))
+                        message &= If(Not Access.Allowed(enumUserPerm.SEE_FINANCIALS), departmentVariances(index).DepartmentName & CStr(LoadResourceString(4824)), departmentVariances(index).DepartmentName & StringTable.StringTable.GetMessageText(25846) & CStr(departmentVariances(index).Variance) & StringTable.StringTable.GetMessageText(4824))
                         exceeded = True
                     End If
                 Next
