@@ -57,6 +57,7 @@ Partial Class RosterForm
                 ' False here, before finalised rosters are sent and before the roster file is
                 ' deleted.
                 If _comodSerialise.WriteRoster(Me, RosterHelpers.RosterDate, _legacyRosterOrig, _legacyRoster, True, StaffAPI, StaffRoster, _currentRoster2, _currentRoster, True, False, True) = False Then
+                    Me.Cursor = Cursors.Default
                     blnResult = False
                     Return blnResult
                 End If
