@@ -19,7 +19,12 @@ Partial Friend Class RosterForm
         If _access Is Nothing Then _access = _comodMain.Clone(Of clAccess)(_comodFiles.Access)
         ' If the user cancels saving pending changes, nothing switches, including the site
         ' selection.
-        If Not ConfirmSaveChanges() Then Exit Sub
+        If Not ConfirmSaveChanges() Then
+            RemoveHandler ComboBox1.SelectedIndexChanged, AddressOf OnPeriodChanged
+            ComboBox1.SelectedItem = prevSite
+            AddHandler ComboBox1.SelectedIndexChanged, AddressOf OnPeriodChanged
+            Exit Sub
+        End If
 
         If Not App.RosterHelpers.CheckUserSiteAccess(Me, CStr(cbo.SelectedItem), _access) Then
             ' The handler is detached while the selection is set back, so restoring the previous
@@ -98,6 +103,7 @@ Partial Friend Class RosterForm
 
             ' When this flag is set, the site is reverted and no roster is shown.
             If frm._proceedWithSave Then
+                frm.Dispose()
                 ComboBox1.SelectedItem = prevSite
                 Exit Sub
             End If
@@ -110,6 +116,7 @@ Partial Friend Class RosterForm
             End If
 
             ShowRoster(selDate, frm._resetNames, frm.PreviousRosterDate, frm.CopyNames, frm._templateRadioSelected, frm.TemplateName)
+            frm.Dispose()
             frm = Nothing
             RunStartupTasks()
         End If
