@@ -91,8 +91,8 @@ Partial Friend Class RosterForm
         Dim frm As frmSelectSite
         Dim strOriginalSite As String
 
-        ' The dropdown handlers are detached first, so they are gone on every path, including the
-        ' ones that cancel the close.
+        ' The dropdown handlers are detached first and attached again on each path that cancels
+        ' the close.
         RemoveHandler cboSort.DropDown, AddressOf OnComboDropDown
         RemoveHandler ComboBox1.DropDown, AddressOf OnComboDropDown
 
@@ -105,11 +105,15 @@ Partial Friend Class RosterForm
         If e.CloseReason = CloseReason.UserClosing AndAlso App.RosterHelpers.IsLocked = True Then
             e.Cancel = True
             HandleLockedRoster()
+            AddHandler cboSort.DropDown, AddressOf OnComboDropDown
+            AddHandler ComboBox1.DropDown, AddressOf OnComboDropDown
             Exit Sub
         End If
 
         If ConfirmSaveChanges() = False Then
             e.Cancel = True
+            AddHandler cboSort.DropDown, AddressOf OnComboDropDown
+            AddHandler ComboBox1.DropDown, AddressOf OnComboDropDown
             Exit Sub
         End If
 
@@ -168,6 +172,9 @@ Partial Friend Class RosterForm
         If frm.retCancelled = True Then
             e.Cancel = True
             _closing = False
+            frm.Dispose()
+            AddHandler cboSort.DropDown, AddressOf OnComboDropDown
+            AddHandler ComboBox1.DropDown, AddressOf OnComboDropDown
             Exit Sub
         End If
 
@@ -181,6 +188,10 @@ Partial Friend Class RosterForm
                 ' If the new site fails to load, the close is cancelled and this window stays
                 ' open.
                 e.Cancel = True
+                _closing = False
+                frm.Dispose()
+                AddHandler cboSort.DropDown, AddressOf OnComboDropDown
+                AddHandler ComboBox1.DropDown, AddressOf OnComboDropDown
                 Exit Sub
             End If
 
@@ -191,6 +202,8 @@ Partial Friend Class RosterForm
             App.RosterHelpers.LoadSite(Me, False, New clAccess.Site(), CStr(GetOriginalUsername()), False)
             strOriginalSite = _comodFiles.Access.MainSiteName
         End If
+
+        frm.Dispose()
 
         Me.Visible = False
 
@@ -249,8 +262,8 @@ Partial Friend Class RosterForm
         rosterPopulatedSuccessfully = False
         selectedDate = Now
 
-        ' Refresh calls stay blocked until the view is loaded. They are unblocked only after
-        ' LoadRosterView.
+        ' Refresh calls stay blocked until the view is loaded, or until reading the roster
+        ' fails.
         GetRosterControl().BlockCallsToRefreshMe()
 
         SetRosterDate(enumRosterType.ROTATING_ROSTER, selectedDate)
@@ -267,6 +280,7 @@ Partial Friend Class RosterForm
             _currentRoster, True, True, rosterPopulatedSuccessfully, True, True) = False Then
 
             'Failed to read roster
+            DirectCast(GetFormInstance(Me), ILeaveView).UnblockCallsToRefreshMe(True)
             Exit Sub
         End If
 
@@ -308,6 +322,7 @@ Partial Friend Class RosterForm
                 _currentRoster, True, True, rosterPopulatedSuccessfully, True, True) = False Then
 
                 'Failed to read roster
+                DirectCast(GetFormInstance(Me), ILeaveView).UnblockCallsToRefreshMe(True)
                 Exit Sub
             End If
         Else
@@ -316,6 +331,8 @@ Partial Friend Class RosterForm
 
             ' When the dialog asks to save, the startup tasks run again and no template is loaded.
             If frmCreate._proceedWithSave = True Then
+                frmCreate.Dispose()
+                DirectCast(GetFormInstance(Me), ILeaveView).UnblockCallsToRefreshMe(True)
                 RunStartupTasks()
                 Exit Sub
             End If
@@ -334,6 +351,8 @@ Partial Friend Class RosterForm
                 _currentRoster, True, True, rosterPopulatedSuccessfully, True, True) = False Then
 
                 'Failed to read roster
+                frmCreate.Dispose()
+                DirectCast(GetFormInstance(Me), ILeaveView).UnblockCallsToRefreshMe(True)
                 Exit Sub
             End If
 
@@ -345,6 +364,7 @@ Partial Friend Class RosterForm
                 blnLoading = True
             End If
 
+            frmCreate.Dispose()
             frmCreate = Nothing
         End If
 
