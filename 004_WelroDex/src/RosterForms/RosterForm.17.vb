@@ -200,8 +200,9 @@ askUser:
         ' Rebuilt from _currentRoster2 each time, so the report shows the current edits.
         _currentRoster = ConvertRosterForPrinting(App.RosterHelpers.RosterDate, _currentRoster2)
 
-        Dim coverage As New frmCoverage(App.RosterHelpers.RosterDate, _comodFiles.GarviDex.FortnightlyRoster, _currentRoster)
-        coverage.ShowDialog(Me)
+        Using coverage As New frmCoverage(App.RosterHelpers.RosterDate, _comodFiles.GarviDex.FortnightlyRoster, _currentRoster)
+            coverage.ShowDialog(Me)
+        End Using
 
     End Sub
 
