@@ -156,6 +156,7 @@ Namespace RosterForms
 
             Dim f As New frmCheckAccruals(_currentRoster, employees)
             f.ShowDialog(Me)
+            f.Dispose()
 
         End Sub
 
@@ -209,6 +210,7 @@ Namespace RosterForms
                 End If
             Next
 
+            g.Dispose()
             combo.DropDownWidth = dropDownWidth
         End Sub
 
