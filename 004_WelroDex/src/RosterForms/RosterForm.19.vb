@@ -49,6 +49,7 @@ Friend Partial Class RosterForm
         Dim objAlert As New frmAlerts(Alerts)
 
         objAlert.ShowDialog()
+        objAlert.Dispose()
     End Sub
 
     Private Sub HandleMouseWheel(sender As System.Object, e As System.Windows.Forms.MouseEventArgs)
