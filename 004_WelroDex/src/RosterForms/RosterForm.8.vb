@@ -97,10 +97,10 @@ Partial Friend Class RosterForm
                 If lo1Rotating.Use Then
                     'Get the rotating week number for the start date
                     ltsElapsed = Date1 - lo1Rotating.StartDate
-                    ' "/" gives a fractional week count, Mod wraps it into the cycle and +1 makes
+                    ' "\" gives a whole week count, Mod wraps it into the cycle and +1 makes
                     ' it one-based. For example, 21 days elapsed on a weekly roster with 4 weeks
-                    ' gives 21/7 = 3, 3 Mod 4 = 3, then week 4.
-                    lnRotWeek = CInt(ltsElapsed.Days / IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7) Mod lo1Rotating.WeekCount + 1)
+                    ' gives 21\7 = 3, 3 Mod 4 = 3, then week 4.
+                    lnRotWeek = CInt(ltsElapsed.Days \ If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7) Mod lo1Rotating.WeekCount + 1)
                     lo2RotatingWk = New ObsaTo.Core.Roster()
                     _comodSerialise.ReadRotatingRoster(Me, Date1, lnRotWeek, RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Nothing, Nothing, lo2RotatingWk, Nothing, Nothing, False, False, False, True, True)
                     _currentRoster2.StaffCodeOrder = _comodMain.Clone(Of List(Of String))(lo2RotatingWk.StaffCodeOrder)
@@ -157,7 +157,7 @@ Partial Friend Class RosterForm
         ' whichever way the roster was built.
         _comodMain.FixRosterRestrictedDepartmentsAndRoles(Me, RosterHelpers.CurrentStaff, Nothing, Nothing, _currentRoster2, RosterHelpers.RosterDate)
 
-        For lnDay = 0 To 13
+        For lnDay = 0 To If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)
             ldDate = RosterHelpers.RosterDate.AddDays(lnDay)
 
             ' Walks backwards so that RemoveAt does not shift the index of a shift still to be
@@ -186,7 +186,7 @@ Partial Friend Class RosterForm
             For lnDeptInfo = 0 To _currentRoster2.Days(ldDate).DepartmentInfo.Count - 1
                 ' Sales overrides are reset to zero so the new period does not inherit figures
                 ' entered for the source roster.
-                _currentRoster2.Days(ldDate).DepartmentInfo(CStr(lnDeptInfo)).OverrideActualSales = 0
+                _currentRoster2.Days(ldDate).DepartmentInfo(_currentRoster2.Days(ldDate).DepartmentInfo.Keys(lnDeptInfo)).OverrideActualSales = 0
             Next lnDeptInfo
         Next lnDay
 
@@ -201,7 +201,7 @@ Partial Friend Class RosterForm
         If RosterHelpers.RosterType = 0 AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
             loPrevDay = New ObsaTo.Core.Roster.Day()
             loNextDay = New ObsaTo.Core.Roster.Day()
-            RosterBridge.GetAdjacentRosterDays(GetParentForm(Me), RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), Nothing, Nothing, Nothing, Nothing, loPrevDay, loNextDay, True)
+            RosterBridge.GetAdjacentRosterDays(GetParentForm(Me), RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, Nothing, Nothing, Nothing, loPrevDay, loNextDay, True)
             ' The boundary days must be loaded into the roster control before GetPreviousDayInfo
             ' reads from it below.
             RefreshBoundaryDays(GetRosterControl(Me), loPrevDay, loNextDay)
