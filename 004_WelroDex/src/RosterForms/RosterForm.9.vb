@@ -6,6 +6,8 @@ Namespace RosterForms
     Partial Friend Class RosterForm
         Inherits Form
 
+        Private _alertsBoldFont As Font
+
         Public Function GetRotatingWeekLabel() As String
             Dim rotatingText As String = ""
 
@@ -84,7 +86,10 @@ Namespace RosterForms
                 If Alerts.Count > 0 Then
                     btnAlerts.Text = "ALERTS (" & CStr(Alerts.Count) & ")"
                     btnAlerts.TextAlign = ContentAlignment.BottomCenter
-                    btnAlerts.Font = New Font(StringTable.StringTable.GetMessageText(213860), 8.75F, FontStyle.Bold)
+                    If _alertsBoldFont Is Nothing Then
+                        _alertsBoldFont = New Font(StringTable.StringTable.GetMessageText(213860), 8.75F, FontStyle.Bold)
+                    End If
+                    btnAlerts.Font = _alertsBoldFont
                     btnAlerts.Image = My.Resources.Alert
                     btnAlerts.ImageAlign = ContentAlignment.TopCenter
 
