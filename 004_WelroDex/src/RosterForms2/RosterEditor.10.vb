@@ -187,7 +187,7 @@ Partial Friend Class RosterEditor
         ' StartingWeekDayIndex. The warning is informational and does not stop loading.
         If StartingWeekDay Mod 7 <> _comodFiles.GarviDex.StartingWeekDayIndex Then
 
-            MessageBox.Show(Me.ParentForm, StringTable.StringTable.GetMessageText(918132) & rosterText & CStr(GetObjectByIndex(998188)) & WeekdayName(StartingWeekDay + 1, False, FirstDayOfWeek.System) & CStr(GetObjectByIndex(778172)) & WeekdayName(_comodFiles.GarviDex.StartingWeekDayIndex + 1, False, FirstDayOfWeek.System), StringTable.StringTable.GetMessageText(547018), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(Me.ParentForm, StringTable.StringTable.GetMessageText(918132) & rosterText & CStr(GetObjectByIndex(998188)) & WeekdayName(StartingWeekDay + 1, False, FirstDayOfWeek.Monday) & CStr(GetObjectByIndex(778172)) & WeekdayName(_comodFiles.GarviDex.StartingWeekDayIndex + 1, False, FirstDayOfWeek.Monday), StringTable.StringTable.GetMessageText(547018), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
 
         End If
 
