@@ -193,8 +193,8 @@ Namespace RosterForms2
                             Next z
 
                             iCount = Me.cboDepartments.Items.Count - 1
-                            ' Starts at 1, so the item at index 0 keeps its check state.
-                            For i = 1 To iCount
+                            ' Starts at 1 in single-department mode, so the entry at index 0 keeps its check state.
+                            For i = If(_comodFiles.GlobalSettings.Roster.MultiDepts, 0, 1) To iCount
                                 SetComboItemChecked(cboDepartments, i, msNewDepartmentFilter.Contains(CStr(cboDepartments.Items(i))))
                             Next i
                         End If
