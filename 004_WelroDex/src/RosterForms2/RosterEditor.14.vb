@@ -90,11 +90,13 @@ Partial Class RosterEditor
                     OnRosterWritten()
 
                 Else
+                    Me.Cursor = Cursors.Default
                     Exit Function
                 End If
 
             Case modEnums.enumRosterType.ROTATING_ROSTER
                 If Not _comodSerialise.WriteRotatingRoster(Me.ParentForm, App.RosterHelpers.RosterDate, App.RosterHelpers.RotationWeek2, Nothing, Nothing, True, _comodFiles.StaffAPI, GeneratedRoster, CurrentRoster, Nothing, True, False, True) Then
+                    Me.Cursor = Cursors.Default
                     Exit Function
                 End If
 
@@ -134,7 +136,7 @@ Partial Class RosterEditor
                 End If
 
                 If Not _comodSerialise.WriteRoster(Me.ParentForm, App.RosterHelpers.RosterDate, Nothing, Nothing, True, _comodFiles.StaffAPI,
-                               GeneratedRoster, CurrentRoster, Nothing, True, False, True) Then Exit Function
+                               GeneratedRoster, CurrentRoster, Nothing, True, False, True) Then Me.Cursor = Cursors.Default : Exit Function
 
                 OnRosterWritten()
 
