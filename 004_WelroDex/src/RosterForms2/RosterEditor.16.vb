@@ -58,7 +58,7 @@ Namespace RosterForms2
 
                     Dim publish As New frmNewLookEmailSend(App.RosterHelpers.RosterDate, ConvertRosterForPrinting2(App.RosterHelpers.RosterDate, CurrentRoster), differences, App.RosterHelpers.RosterType, App.RosterHelpers.DepartmentFilter)
                     publish.ShowDialog(Me)
-                    If publish.retCancelled Then Return
+                    If publish.retCancelled Then publish.Dispose() : Return
 
                     ' Days are reached by index through the key collection, and every day is
                     ' marked the same way.
@@ -101,6 +101,7 @@ Namespace RosterForms2
                         modRosterPublishing.SetPublishedRoster(Cloud.Session.modSession.Username, Published_Roster, publish.PublishedDepartments, Me.ParentForm)
                         modRosterPublishing.SendPushNotificationRosterPublished(Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, _comodFiles.GarviDex.FortnightlyRoster, isAlreadyPublished, modRosterPublishing.RosterPushWhat.Staff, publish.PublishedStaff)
                     End If
+                    publish.Dispose()
 
                 Case modEnums.enmRosterPublishOptions.PORTAL_ONLY
                     Dim selectedDepts As New List(Of String)
@@ -117,6 +118,7 @@ Namespace RosterForms2
                             Else
                                 cancelled = True
                             End If
+                            .Dispose()
                         End With
                     End If
                     ' When departments are not used, no dialog is shown, selectedDepts stays empty
@@ -172,7 +174,7 @@ Namespace RosterForms2
                     If _comodFiles.GarviDex.SMS.Enabled Then
                         Dim publish As New frmNewLookSMSSend(App.RosterHelpers.RosterDate, ConvertRosterForPrinting2(App.RosterHelpers.RosterDate, CurrentRoster))
                         publish.ShowDialog(Me)
-                        If publish.retCancelled Then Return
+                        If publish.retCancelled Then publish.Dispose() : Return
 
                         For cntr As Integer = 0 To CurrentRoster.Days.Count - 1
                             Dim day As Date = CurrentRoster.Days.Keys(cntr)
@@ -191,10 +193,11 @@ Namespace RosterForms2
 
                         SaveRoster()
                         If RosterUtilsv2_0.modAPIRosterv2_0.Published(Published_Roster) Then
-                            App.RosterHelpers.PublishRosterChanges(originalRoster, Published_Roster, My.Forms.frmEmailRoster.PublishedDepartments)
+                            App.RosterHelpers.PublishRosterChanges(originalRoster, Published_Roster, publish.PublishedDepartments)
                             modRosterPublishing.SetPublishedRoster(Cloud.Session.modSession.Username, Published_Roster, publish.PublishedDepartments, Me.ParentForm)
                             modRosterPublishing.SendPushNotificationRosterPublished(Cloud.Session.modSession.Username, App.RosterHelpers.RosterDate, _comodFiles.GarviDex.FortnightlyRoster, isAlreadyPublished, modRosterPublishing.RosterPushWhat.Staff, publish.PublishedStaff)
                         End If
+                        publish.Dispose()
                     Else
                         ' DefaultButton2 makes No the default, so pressing Enter does not open
                         ' anything.
