@@ -151,8 +151,9 @@ Partial Friend Class RosterEditor
                 End If
             Next
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetObjectByIndex(214666)), MsgBoxStyle.OkOnly, Nothing)
-            ' This moves to the chosen employee's page. The changed flag is set only when that
-            ' page is found.
+            mbChangedForNewLook = True
+            ' This moves to the chosen employee's page. The changed flag is set whether or not
+            ' that page is found.
             For iItemIndex = 0 To GetRecordIndex(scrDays) Step 1
                 If scrDays.Items(iItemIndex) = selectEmp.nlcbEmployees.Text Then
                     CType(GetDaysScrollBar(Me), ClientControls.ButtonListPanel).ShowPage(True, iItemIndex)
