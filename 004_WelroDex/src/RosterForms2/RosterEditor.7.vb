@@ -180,9 +180,9 @@ Partial Friend Class RosterEditor
                 deptKey = CurrentRoster.Days(dayDate).DepartmentInfo.Keys(deptIndex)
                 ' The override is reset even on entries that are removed just after.
                 CurrentRoster.Days(dayDate).DepartmentInfo(deptKey).OverrideActualSales = 0.0F
-                ' Every non-blank key is removed. The blank key survives only when no restriction
-                ' applies or the blank key is in the restricted list.
-                If deptKey <> "" OrElse (restrictedDepts.Count > 0 AndAlso Not restrictedDepts.Contains(deptKey)) Then
+                ' A non-blank key is removed only when a restriction applies and the key is not in
+                ' the restricted list. The blank key is always kept.
+                If deptKey <> "" AndAlso (restrictedDepts.Count > 0 AndAlso Not restrictedDepts.Contains(deptKey)) Then
                     CurrentRoster.Days(dayDate).DepartmentInfo.Remove(deptKey)
                 End If
             Next
@@ -200,7 +200,7 @@ Partial Friend Class RosterEditor
         If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER AndAlso HasFullDayBusinessHours(_comodFiles.GarviDex) Then
             firstDay = New Roster.Day
             lastDay = New Roster.Day
-            RosterSerialisation.RosterBridge.GetAdjacentRosterDays(Me.ParentForm, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), Nothing, Nothing, Nothing, Nothing, firstDay, lastDay, True)
+            RosterSerialisation.RosterBridge.GetAdjacentRosterDays(Me.ParentForm, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, Nothing, Nothing, Nothing, firstDay, lastDay, True)
             RefreshLastAndFirstDays(firstDay, lastDay)
             ' Only the first day's shifts are trimmed. Splits that overlap the same staff member's
             ' shifts in the previous period and in the next period are subtracted.
