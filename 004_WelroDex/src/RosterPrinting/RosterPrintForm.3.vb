@@ -223,6 +223,8 @@ Partial Friend Class RosterPrintForm
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetResourceString(224988)), MsgBoxStyle.OkOnly, Nothing)
         End If
 
+        previewDialog.Dispose()
+
     End Sub
 
     Private Sub OnFormLoad2(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -281,6 +283,9 @@ Partial Friend Class RosterPrintForm
 
                 If refreshedData IsNot Nothing Then Me._rosterPrinter.ReplacePrintData(refreshedData)
 
+                Me._landscape = landscape
+                printerDialog.Document.DefaultPageSettings.Landscape = landscape
+
                 printerDialog.Document.Print()
             End If
 
@@ -319,7 +324,7 @@ Partial Friend Class RosterPrintForm
 
             '-- REFRESH DATA
             If exportHandler IsNot Nothing Then
-                exportHandler(True, True, Me._selectedDepartments, Me.PrintDataPrevious, Me.chkPrintNames.Checked, Me.chkDepartmentPerPage.Checked, Me._landscape)
+                exportHandler(False, True, Me._selectedDepartments, Me.PrintDataPrevious, Me.chkPrintNames.Checked, Me.chkDepartmentPerPage.Checked, Me._landscape)
             End If
 
             Dim pageHandler As PageChangedHandler = Me.PreviewState
