@@ -197,7 +197,7 @@ Partial Friend Class RosterPrintForm
 
         RaiseEvent PageLayout(data, _selectedDepartments, Me, HeaderText)
 
-        If data.Sections.Count > 0 Then
+        If data IsNot Nothing AndAlso data.Sections.Count > 0 Then
             preview = New GoodPrintPreviewDialog()
             If data IsNot Nothing Then
                 _rosterPrinter.ReplacePrintData(data)
@@ -211,6 +211,7 @@ Partial Friend Class RosterPrintForm
             Else
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
             End If
+            preview.Dispose()
         End If
     End Sub
 
