@@ -84,6 +84,8 @@ Partial Friend Class RosterPrintForm
                                         StringTable.StringTable.GetMessageText(29592), CallType.Get)) Then
                         prr = CStr(CallByName(CallByName(prt, StringTable.StringTable.GetMessageText(619918), CallType.Get),
                                               StringTable.StringTable.GetMessageText(32438), CallType.Get))
+                    Else
+                        prr = ""
                     End If
                     SelectedDepts.Add(prr)
                 Else
@@ -112,6 +114,7 @@ Partial Friend Class RosterPrintForm
         pd.Document.DefaultPageSettings.Landscape = landscape
         pd.WindowState = FormWindowState.Maximized
         pd.ShowDialog(Me)
+        pd.Dispose()
 
     End Sub
 
