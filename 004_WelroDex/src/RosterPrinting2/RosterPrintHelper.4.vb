@@ -235,6 +235,7 @@ Partial Module RosterPrintHelper
                     ' The fortnight subtotal shows half the configured amount instead of adding up
                     ' the day cells.
                     xSubsubItem = lviLastChild.SubItems.Add(Format(GlobalSettings.Roster.SpreadAmountAcrossBudgets / 2, "0.00"))
+                    dblTotal1 += GlobalSettings.Roster.SpreadAmountAcrossBudgets / 2
                     xSubsubItem.BackColor = Drawing.Color.DarkSeaGreen
                     xSubsubItem.ForeColor = Drawing.Color.White
 
@@ -253,6 +254,7 @@ Partial Module RosterPrintHelper
                         End If
                     Next
                     xSubsubItem = lviLastChild.SubItems.Add(Format(GlobalSettings.Roster.SpreadAmountAcrossBudgets / 2, "0.00"))
+                    dblTotal2 += GlobalSettings.Roster.SpreadAmountAcrossBudgets / 2
                     xSubsubItem.BackColor = Drawing.Color.DarkSeaGreen
                     xSubsubItem.ForeColor = Drawing.Color.White
 
