@@ -107,7 +107,7 @@ Partial Module RosterPrintHelper
 
                                 Else
                                     totWage += 0
-                                    dayHdts(i) += 0
+                                    dayHdts(i) += rowHjrs(i)
                                     totHdts(i) += 0
 
                                 End If
@@ -248,7 +248,7 @@ Partial Module RosterPrintHelper
 
         Dim lv As New ListView
 
-        Dim thisDayGrp As clPayGroup = If(CurrentRosterType = enumRosterType.ROTATING_ROSTER, Groups.GetPayGroupAt(GroupDate), Groups.Current)
+        Dim thisDayGrp As clPayGroup = If(RosterType = enumRosterType.ROTATING_ROSTER, Groups.GetPayGroupAt(GroupDate), Groups.Current)
 
         SubmittedRoster = Clone(Of clSubmitted)(Submitted)
         PreviousRoster = Clone(Of clRoster)(Roster)
