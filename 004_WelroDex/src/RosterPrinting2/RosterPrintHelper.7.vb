@@ -317,9 +317,9 @@ Partial Module RosterPrintHelper
                 TotalWeek1 += DayMinutesWorked
 
                 If ShowDoll Then
-                    ' In week 2 only the split-span test applies; the day wage is not checked on
-                    ' its own.
-                    If (oRow.Days(ixDay).PaidSplits.Count > 0 AndAlso Not (oRow.Days(ixDay).PaidSplits.Item(0).Span.StartTime = oRow.Days(ixDay).PaidSplits(oRow.Days(ixDay).PaidSplits.Count - 1).Span.EndTime)) Then
+                    ' In week 2 the same test applies as in week 1: a non-zero split span or a
+                    ' wage above zero.
+                    If (oRow.Days(ixDay).PaidSplits.Count > 0 AndAlso Not (oRow.Days(ixDay).PaidSplits.Item(0).Span.StartTime = oRow.Days(ixDay).PaidSplits(oRow.Days(ixDay).PaidSplits.Count - 1).Span.EndTime)) OrElse oRow.Days(ixDay).TotalDayWage > 0 Then
                         If UseTotalHoursCount Then
                             WeekdayHoursTotal(ixDay) += oRow.Days(ixDay).TotalDayWage
                             TotalDollarWeek2 += oRow.Days(ixDay).TotalDayWage
