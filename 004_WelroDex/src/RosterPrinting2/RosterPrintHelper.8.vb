@@ -312,6 +312,7 @@ Partial Module RosterPrintHelper
 
       ' The handler stays attached until every FormattedValue has been read above.
       RemoveHandler dgvTemp.CellFormatting, AddressOf FormatBudgetCell
+      dgvTemp.Dispose()
 
       Return True
 
