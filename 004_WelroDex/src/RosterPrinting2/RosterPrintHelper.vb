@@ -58,7 +58,7 @@ Partial Module RosterPrintHelper
         Dim Section As clPrintData.SectionDetail
         Dim Row As clPrintData.RowDetail
 
-        Section = New clPrintData.SectionDetail("Availability Report" & If(Title <> "", ": " & Title & " ", "") & " Last Updated On: " & Format(Now, "ddd dd MMM yy hh:mm:ss tt") & If(LocationListStr <> "", " (" & LocationListStr, ""), 12, 28, 100, False)
+        Section = New clPrintData.SectionDetail("Availability Report" & If(Title <> "", ": " & Title & " ", "") & " Last Updated On: " & Format(Now, "ddd dd MMM yy hh:mm:ss tt") & If(LocationListStr <> "", " (" & LocationListStr & ")", ""), 12, 28, 100, False)
 
         Dim AddedHeadings As Boolean
         AddedHeadings = False
@@ -110,7 +110,7 @@ Partial Module RosterPrintHelper
                         Row.Cells.AddText(Format(.StartDate, "ddd dd MMM yy"), enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                         Row.Cells.AddText(Format(.EndDate.Date, "ddd dd MMM yy"), enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                         Row2.Cells.AddText("", enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
-                        Row2.Cells.AddText("Week 1", enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+                        Row2.Cells.AddText("Week 2", enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                         Row2.Cells.AddText("", enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
 
                         'Check the total length of availability since a start date to determine
@@ -341,7 +341,7 @@ Partial Module RosterPrintHelper
 
         Dates = GetRosterFileDates(ParentForm, DateTime.MinValue, False, False, False, True, modSession.enumStatus.All, True, False, ReturnedFiles)
 
-        If Dates.Count = -1 Then
+        If Dates.Count = 0 Then
             Return False
         End If
 
