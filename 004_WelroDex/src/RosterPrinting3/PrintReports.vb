@@ -155,7 +155,7 @@ Module PrintReports
                     If Not lEntry.ClockTimes(lEntry.ClockTimes.Count - 1).IsMobile OrElse Not iSplitMobile Then
                         ' lastCode accumulates listed staff codes so each person appears once
                         ' across both lists.
-                        If Not lastCode.Contains(lEntry.StaffCode) Then
+                        If Not (StringTable.StringTable.GetMessageText(4824) & lastCode).Contains(StringTable.StringTable.GetMessageText(4824) & lEntry.StaffCode & StringTable.StringTable.GetMessageText(4824)) Then
                             If iAssociationAreas.Count = 0 OrElse iAssociationAreas.Contains(lWage) Then
                                 lastCode = lastCode & lEntry.StaffCode & StringTable.StringTable.GetMessageText(4824)
                                 ' The hour is shown in 12-hour form with the matching suffix text.
@@ -179,7 +179,7 @@ Module PrintReports
                                             StringTable.StringTable.GetMessageText(522974) &
                                             lHour &
                                             StringTable.StringTable.GetMessageText(24932) &
-                                            lEntry.ClockTimes(lEntry.ClockTimes.Count - 1).Time.Minute &
+                                            lEntry.ClockTimes(lEntry.ClockTimes.Count - 1).Time.Minute.ToString("00") &
                                             lAmPm &
                                             If(lShowDept, StringTable.StringTable.GetMessageText(44902) & lWage & StringTable.StringTable.GetMessageText(16844), ""))
                             End If
@@ -187,7 +187,7 @@ Module PrintReports
                     End If
 
                     If lEntry.ClockTimes(lEntry.ClockTimes.Count - 1).IsMobile Then
-                        If iSplitMobile AndAlso Not lastCode.Contains(lEntry.StaffCode) Then
+                        If iSplitMobile AndAlso Not (StringTable.StringTable.GetMessageText(4824) & lastCode).Contains(StringTable.StringTable.GetMessageText(4824) & lEntry.StaffCode & StringTable.StringTable.GetMessageText(4824)) Then
                             If iAssociationAreas.Count = 0 OrElse iAssociationAreas.Contains(lWage) Then
                                 lastCode = lastCode & lEntry.StaffCode & StringTable.StringTable.GetMessageText(4824)
                                 Dim lHour As Integer = lEntry.ClockTimes(lEntry.ClockTimes.Count - 1).Time.Hour
@@ -206,7 +206,7 @@ Module PrintReports
                                             StringTable.StringTable.GetMessageText(522974) &
                                             lHour &
                                             StringTable.StringTable.GetMessageText(24932) &
-                                            lEntry.ClockTimes(lEntry.ClockTimes.Count - 1).Time.Minute &
+                                            lEntry.ClockTimes(lEntry.ClockTimes.Count - 1).Time.Minute.ToString("00") &
                                             lAmPm &
                                             If(lShowDept, StringTable.StringTable.GetMessageText(44902) & lWage & StringTable.StringTable.GetMessageText(16844), ""))
                             End If
@@ -803,7 +803,7 @@ Module PrintReports
                     If lRosterDay.Rows(lRow).Splits.Count > 0 Then
                         lSplit = lRosterDay.Rows(lRow).Splits(lSplitIndex)
                         If lSplitIndex = 0 AndAlso lRosterDay.Rows(lRow).Splits.Count = 1 Then
-                            If lSplit.Span.EndTime.ToDate(lTodayThenForward, False) < lTodayThenForward Then
+                            If lSplit.Span.EndTime.ToDate(lTodayThenForward, False) > lTodayThenForward Then
                                 If Not lLeaveRoles.Contains(lSplit.RoleType) Then
                                     lOnShift = True
                                 End If
