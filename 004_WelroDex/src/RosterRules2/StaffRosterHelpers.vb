@@ -857,8 +857,10 @@ Module StaffRosterHelpers
 
             If StaffAPI.Items(st).Code = StaffCode Then
 
-                For d As Integer = 0 To StaffAPI.Items(st).SiteInfo(SiteName).ShiftTemplates(CInt(StaffCode)).Days.Count() - 1
-                    Total += StaffAPI.Items(st).SiteInfo(SiteName).ShiftTemplates(CInt(StaffCode)).Days(d).Splits.Count
+                For t As Integer = 0 To StaffAPI.Items(st).SiteInfo(SiteName).ShiftTemplates.Count - 1
+                    For d As Integer = 0 To StaffAPI.Items(st).SiteInfo(SiteName).ShiftTemplates(t).Days.Count() - 1
+                        Total += StaffAPI.Items(st).SiteInfo(SiteName).ShiftTemplates(t).Days(d).Splits.Count
+                    Next
                 Next
                 Return Total
             End If
