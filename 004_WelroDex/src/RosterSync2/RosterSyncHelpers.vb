@@ -376,9 +376,11 @@ Module RosterSyncHelpers
                             messages.Add(StringTables.GetMessageText(657702))
                         End If
                         messages.Add(StringTables.GetMessageText(657776) & mapping.ExtDescription & StringTables.GetMessageText(657832) & newRole)
-                        ' newColours.Add throws if two descriptions shorten to the same name.
+                        ' Descriptions that shorten to the same name share one allowance.
                         roleMap.Add(mapping.ExtSysId, newRole)
-                        newColours.Add(newRole, New Core.Colour)
+                        If Not newColours.ContainsKey(newRole) Then
+                            newColours.Add(newRole, New Core.Colour)
+                        End If
                         Dim foreColour As Color = Color.Black
                         ' SSColor is read as an HTML colour string for the background; the text is
                         ' always black.
@@ -435,6 +437,9 @@ Module RosterSyncHelpers
 StartImport:
         roster = CType(Core.JSONDeserialise(Core.JSONSerialise(originalRoster, New String() {}), GetType(Core.Roster)), Core.Roster)
         Dim softSettings As Core.GarviDexSettings = LoadSoftSettings(siteCode)
+        If softSettings Is Nothing Then
+            Return
+        End If
         Dim weekStart As Date = roster.StartDate
         Dim errors As New List(Of SSError)
         Dim siteStaff As Core.StaffList = Nothing
@@ -477,6 +482,7 @@ StartImport:
 
         If Not StaffUtilsv2_0.modAPIStaffv2_0.Read(Nothing, siteCode, Not softSettings.UsePayrollDept, False, False, allStaff, siteStaff, True, False, True, False) Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Nothing, StringTables.GetMessageText(658070), MsgBoxStyle.OkOnly, StringTables.GetMessageText(658040))
+            Return
         End If
 
         Dim roleMap As New SortedList(Of String, String)
@@ -531,7 +537,7 @@ StartImport:
                     ' when its code is on the site list and its first staff mapping has a
                     ' non-empty DomeOperatorID, because the import rebuilds it. Shifts for codes
                     ' not on the site list are kept and reported. With the flag off, named shifts
-                    ' are left untouched.
+                    ' are removed.
                     If staffCode <> "" AndAlso config.PreserveBridaToShiftsForUnknownOPS Then
                         Dim domeOperatorId As String = ""
                         If staffByStaffCode.ContainsKey(staffCode) Then
@@ -565,6 +571,8 @@ StartImport:
                             text &= StringTables.GetMessageText(658596)
                             messages.Add(text)
                         End If
+                        roster.Days(dayDate).Shifts.RemoveAt(shiftIndex)
+                    ElseIf staffCode <> "" Then
                         roster.Days(dayDate).Shifts.RemoveAt(shiftIndex)
                     End If
                 Next
@@ -721,7 +729,7 @@ StartImport:
                         text = StringTables.GetMessageText(659810) & roleMapping.ExtDescription & StringTables.GetMessageText(32296)
                         text &= StringTables.GetMessageText(659282)
                         text = text & StringTables.GetMessageText(126568) & If(ssOperator Is Nothing, domeOperatorId & StringTables.GetMessageText(4832), "")
-                        text = StringTables.GetMessageText(659306)
+                        text &= StringTables.GetMessageText(659306)
                         If ssOperator IsNot Nothing Then
                             text = text & ssOperator.firstname & StringTables.GetMessageText(4832) & ssOperator.lastname & StringTables.GetMessageText(4832) & If(ssOperator.display_name <> "", StringTables.GetMessageText(44902) & ssOperator.display_name & StringTables.GetMessageText(16844), "")
                         Else
@@ -933,7 +941,7 @@ StartImport:
             Dim newShift As Core.Roster.Shift = _comodMain.Clone(Of Core.Roster.Shift)(copy)
             newShift.Splits.Clear()
             If newSplits(newSplits.Count - 1).EndTime < lastSplit.EndTime Then
-                _comodMain.Clone(Of Core.Roster.Split)(lastSplit)
+                lastSplit = _comodMain.Clone(Of Core.Roster.Split)(lastSplit)
                 lastSplit.StartTime = newSplits(newSplits.Count - 1).EndTime
             End If
             splits = newSplits
@@ -1000,7 +1008,7 @@ StartImport:
         Dim newShift As Core.Roster.Shift = _comodMain.Clone(Of Core.Roster.Shift)(copy)
         newShift.Splits.Clear()
         If newSplits(newSplits.Count - 1).EndTime < lastSplit.EndTime Then
-            _comodMain.Clone(Of Core.Roster.Split)(lastSplit)
+            lastSplit = _comodMain.Clone(Of Core.Roster.Split)(lastSplit)
             lastSplit.StartTime = newSplits(newSplits.Count - 1).EndTime
         End If
         splits = newSplits
