@@ -97,8 +97,10 @@ Partial Friend Class uctPaysNewLook
 
         Next
 
-        e.Graphics.DrawLine(New Drawing.Pen(System.Drawing.Color.FromArgb(255, 232, 232, 232)), GetControlLeftOffset(Me), max, i + w, max)
-        e.Graphics.DrawLine(New Drawing.Pen(System.Drawing.Color.FromArgb(255, 232, 232, 232)), GetControlLeftOffset(Me), 0, Me.Left, max)
+        Using p As New Drawing.Pen(System.Drawing.Color.FromArgb(255, 232, 232, 232))
+            e.Graphics.DrawLine(p, GetControlLeftOffset(Me), max, i + w, max)
+            e.Graphics.DrawLine(p, Me.Left, 0, Me.Left, max)
+        End Using
     End Sub
 
     Private Sub PaintPayDividers(sender As Object, e As EventArgs)
