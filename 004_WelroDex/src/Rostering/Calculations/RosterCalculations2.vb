@@ -303,7 +303,7 @@ Module RosterCalculations2
     Public Function CountShiftsWithMinutes(ByVal RosterDay As Day, ByVal Departments As List(Of String), ByVal roles As List(Of String), ByVal deductBreaks As Boolean, ByVal breakThreshold As Integer, ByVal breakMinutes As Integer) As Integer
         Dim numberstaff As Integer = 0
         For b = 0 To RosterDay.Shifts.Count - 1
-            If TotalMinutesForRolesAndDepartments(RosterDay, Departments, roles, deductBreaks, breakThreshold, breakMinutes) > 0 Then
+            If _Shift.modAPIShift.MinutesRostered(RosterDay.Shifts(b), Departments, roles, deductBreaks, breakThreshold, breakMinutes) > 0 Then
                 numberstaff = numberstaff + 1
             End If
         Next
