@@ -55,15 +55,16 @@ Namespace SiteSync
                 Return False
             End If
 
-            If LoadPayGroups(owner) = False Then
-                Return False
-            End If
+            Dim bPayGroupsLoaded As Boolean = LoadPayGroups(owner)
 
             ' These flags are read now because the restore below overwrites GarviDex and Groups
             ' with the snapshots of the previous site.
-            Dim bSeparateSitesEachHaveOwnAccrualSection As Boolean = _comodFiles.Groups.At(Now()).UsesAccruals()
-            bMainSiteMaintainsAccruals = _comodFiles.GarviDex.SiteMaintainsAccruals
-            bMainSiteImportsBatches = _comodFiles.GarviDex.AllowCentralAccrualImport
+            Dim bSeparateSitesEachHaveOwnAccrualSection As Boolean = False
+            If bPayGroupsLoaded = True Then
+                bSeparateSitesEachHaveOwnAccrualSection = _comodFiles.Groups.At(Now()).UsesAccruals()
+                bMainSiteMaintainsAccruals = _comodFiles.GarviDex.SiteMaintainsAccruals
+                bMainSiteImportsBatches = _comodFiles.GarviDex.AllowCentralAccrualImport
+            End If
             oGarviDexSite = Nothing
 
             ' This returns to the site that was active before the switch, or to the main site when
@@ -81,6 +82,10 @@ Namespace SiteSync
                 _comodFiles.GarviDex = _comodMain.Clone(oGarviDexSettingsOld)
                 _comodFiles.Batches = oBatchesOld
                 _comodFiles.Groups = _comodMain.Clone(oGroupsOld)
+            End If
+
+            If bPayGroupsLoaded = False Then
+                Return False
             End If
 
             If bSeparateSitesEachHaveOwnAccrualSection = True Then
