@@ -16,7 +16,7 @@ Friend Class SnapLineDesigner
             If uctGroupCheckControl IsNot Nothing Then
 
                 'Add the Control-specific lines.
-                Dim checkDesigner As System.ComponentModel.Design.IDesigner = System.ComponentModel.TypeDescriptor.CreateDesigner(uctGroupCheckControl.chkMain, GetType(System.Windows.Forms.Design.ControlDesigner))
+                Dim checkDesigner As System.ComponentModel.Design.IDesigner = System.ComponentModel.TypeDescriptor.CreateDesigner(uctGroupCheckControl.chkMain, GetType(System.ComponentModel.Design.IDesigner))
 
                 If checkDesigner IsNot Nothing Then
                     ' The new designer is not attached to chkMain until Initialize runs, and its
