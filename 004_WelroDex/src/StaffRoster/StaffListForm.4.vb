@@ -50,10 +50,15 @@ Partial Friend Class StaffListForm
         RunSizeStaffListColumns(Me)
 
         flareStaff = Nothing
-        ' flareStaff stays Nothing unless _hasPendingChanges is set.
-        If _hasPendingChanges Then
+        ' flareStaff stays Nothing unless _hasPendingChanges is set or onboarding selection 2 is
+        ' filtered, and is Nothing again if the fetch reports an error.
+        If _hasPendingChanges OrElse (filterOnboarding AndAlso cbOnboard.SelectedIndex = 2) Then
             flareError = ""
             WelroDex._comodMain.BridaToAPIv2_0.GetFlareOnboardedStaff(WelroDex.Cloud.Session.modSession.Username, flareStaff, flareError)
+            If flareError <> "" Then
+                MessageBox.Show(flareError)
+                flareStaff = Nothing
+            End If
         End If
 
         ' These are the sites that name storeName as their separate payroll main site. Staff
@@ -106,7 +111,9 @@ Partial Friend Class StaffListForm
                             If Me.AllStaff.Items(staffIndex).SiteInfo(GetUsernameForStore()).FlareId = 0 Then
                                 show = False
                             End If
-                            If show Then
+                            If flareStaff Is Nothing Then
+                                show = False
+                            ElseIf show Then
                                 For flareIndex = 0 To flareStaff.Items.Count - 1
                                     If flareStaff.Items(flareIndex)._id = Me.AllStaff.Items(staffIndex).Code Then
                                         show = False
