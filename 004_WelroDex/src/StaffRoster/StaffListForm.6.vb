@@ -199,9 +199,8 @@ Partial Friend Class StaffListForm
                             sDeptsJson = JSONSerialise(_comodFiles.Depts)
                         End If
 
-                        ' Encoding.ASCII turns every character outside ASCII into '?' in the
-                        ' attached JSON.
-                        Dim aBackupBytes As Byte() = System.Text.Encoding.ASCII.GetBytes(sBackupJson)
+                        ' The backup JSON is attached as UTF-8 so every character is kept.
+                        Dim aBackupBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(sBackupJson)
                         Using msBackup As New MemoryStream(aBackupBytes, 0, aBackupBytes.Length, False, True)
                             lclsEmail.Attachments.Add(New EmailMessage.Attachment(StringTable.StringTable.GetMessageText(16502), msBackup))
                             msBackup.Close()
