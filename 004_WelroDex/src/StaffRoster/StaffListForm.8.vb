@@ -102,7 +102,7 @@ SkipUser:
         sctMain.ApplyColumnStyle(1, WelroDex.modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Regular)
         sctMain.ApplyColumnStyle(2, WelroDex.modPrint.enumTextAlignment.MiddleLeft, 12, FontStyle.Regular)
         If booShowFinancials Then
-            sctMain.ApplyColumnStyle(3, WelroDex.modPrint.enumTextAlignment.MiddleRight, 12, FontStyle.Regular)
+            sctMain.ApplyColumnStyle(4, WelroDex.modPrint.enumTextAlignment.MiddleRight, 12, FontStyle.Regular)
         End If
 
         mclsReport.Sections.Add(sctMain)
