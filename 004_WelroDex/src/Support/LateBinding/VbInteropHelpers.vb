@@ -46,12 +46,12 @@ Module VbInteropHelpers
 
                 ' When the count is zero, no fields are filled.
                 For S = 0 To CallByName(StaffPairs, StringTable.StringTable.GetMessageText(32594), CallType.Get) - 1
-                    ' Each entry is split on "=", so the name is the text before the first "=" and
-                    ' the value runs only to the next "=". For example, "Role=Admin=1" gives
-                    ' "Role" and "Admin". An entry with no "=" throws here, outside the inner Try,
-                    ' so the whole lookup returns an empty link.
+                    ' Each entry is split on the first "=", so the name is the text before it and
+                    ' the value is everything after it. For example, "Role=Admin=1" gives
+                    ' "Role" and "Admin=1". An entry with no "=" is skipped.
+                    If Not StaffPairs(S).ToString.Contains("=") Then Continue For
                     FldName = StaffPairs(S).ToString.Split("="c)(0)
-                    FldVal = StaffPairs(S).ToString.Split("="c)(1)
+                    FldVal = StaffPairs(S).ToString.Split(New Char() {"="c}, 2)(1)
 
                     ' Unknown field names, and values a field rejects, are skipped so one bad pair
                     ' does not drop the rest.
@@ -181,7 +181,8 @@ Module VbInteropHelpers
 
     ''' <summary>
     ''' This returns True without contacting the server when changes are off and not overridden, so
-    ''' True does not prove the query ran. Otherwise it returns False only when something throws.
+    ''' True does not prove the query ran. Otherwise it returns False when something throws or the
+    ''' reply's success marker is false.
     ''' </summary>
     Public Function ExecuteGuardedQuery(QueryText As String) As Boolean
         If modSession.DisableChangesToDataOnServer And Not modSportal.OverrideDisableChangesToDataOnServer Then
@@ -206,7 +207,7 @@ Module VbInteropHelpers
             ' If the reply lacks this member, CallByName throws, and the method returns False.
             Dim HasMarker As Boolean = CallByName(QueryResult, StringTable.StringTable.GetMessageText(73004), CallType.Get, StringTable.StringTable.GetMessageText(16086))
 
-            Return True
+            Return HasMarker
         Catch ex As Exception
             Return False
         End Try
