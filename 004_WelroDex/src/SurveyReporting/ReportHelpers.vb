@@ -235,6 +235,9 @@ Module ReportHelpers
                 End If
 1330:
                 If Not IsWithinDateRange Then
+                    If FromDate <> #1/1/1900# Then
+                        Continue For
+                    End If
 1331:
                     ' Outside a range, responses from today are held back until a later day.
                     If DateDiff(DateInterval.Day, ThisResponseDate.Date, Now.Date) < 1 Then
