@@ -317,7 +317,7 @@ Module TimesheetPrinter
               staff.Item(t).ExternalPayrollCode = staff.Item(t).Custom(0)
             End If
           ElseIf Cloud.Session.modSession.Username = StringTable.StringTable.GetMessageText(134248) Then
-            If staff.Item(t).Custom(1) <> "" Then
+            If staff.Item(t).Custom.Count > 1 AndAlso staff.Item(t).Custom(1) <> "" Then
               staff.Item(t).ExternalPayrollCode = staff.Item(t).Custom(1)
             End If
           End If
@@ -1190,7 +1190,7 @@ Module TimesheetPrinter
 
         lclAward = _comodMain.UseCustomisedAwardFromTimesheetOrServer(timesheet, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
 
-        rChoice = New DepartmentPrinting.PrintOptionsForm
+        rChoice = Nothing
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
           rChoice = New DataLibrary.PrintOptionsForm(StringTable.StringTable.GetMessageText(238348), StringTable.StringTable.GetMessageText(238348), secfrom, pdftoprompt, lclAward, True, False, StringTable.StringTable.GetMessageText(281156), printData, deptPrintData, True, StringTable.StringTable.GetMessageText(281196), deletepdf, False, False, summaryPrintData, "", False)
@@ -1234,6 +1234,7 @@ Module TimesheetPrinter
         ' written back.
         _comodFiles.LocOpts.showEmptyColumnsOnBreakdowns = rChoice.chkOpt.Checked
         _comodSerialise.WriteLocOpts(frm)
+        rChoice.Dispose()
 
       End If
 
