@@ -276,7 +276,10 @@ Module PayrollTimesheetImporter
             ' The label only supplies a Graphics object. The width of the measured sample text at
             ' 12 points sets the wrap width used to size each row's height from the site column
             ' text.
-            Dim TextSize As SizeF = MeasureLabel.CreateGraphics().MeasureString(StringTable.StringTable.GetMessageText(247458), New Font(StringTable.StringTable.GetMessageText(35834), 12.0F, FontStyle.Regular))
+            Dim TextSize As SizeF
+            Using MeasureGraphics As Graphics = MeasureLabel.CreateGraphics(), MeasureFont As New Font(StringTable.StringTable.GetMessageText(35834), 12.0F, FontStyle.Regular)
+                TextSize = MeasureGraphics.MeasureString(StringTable.StringTable.GetMessageText(247458), MeasureFont)
+            End Using
             Dim ColumnWidth As Integer = CInt(TextSize.Width)
             Body.Height = _comodMain.measureStringHeight(RosDT.Rows(Fix)(StringTable.StringTable.GetMessageText(272348)).ToString(), ColumnWidth, Nothing)
             MeasureLabel.Dispose()
