@@ -190,9 +190,9 @@ Namespace WelroDex.AccessUtilsv2_0
         ' SuppressAllErrorMessages is passed to DoProcess and also hides the message box below.
         toReplace = _comodLockForm.DoProcess(Form, AddressOf ReplaceAccess, toReplace, "", "", False, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
 
-        If toReplace.ProcessSucceeded Then
+        If toReplace IsNot Nothing AndAlso toReplace.ProcessSucceeded Then
             Return True
-        ElseIf Not SuppressAllErrorMessages Then
+        ElseIf toReplace IsNot Nothing AndAlso Not SuppressAllErrorMessages Then
             MessageBox.Show(Form, toReplace.Message, My.Application.Info.AssemblyName)
         End If
         Return False
@@ -294,9 +294,9 @@ Namespace WelroDex.AccessUtilsv2_0
 
         toReturn = _comodLockForm.DoProcess(Nothing, AddressOf ReplaceAccess, toReplace, "", "", False, True, False)
 
-        If toReturn.ProcessSucceeded Then
+        If toReturn IsNot Nothing AndAlso toReturn.ProcessSucceeded Then
             Return True
-        Else
+        ElseIf toReturn IsNot Nothing Then
             outError = toReturn.Message
         End If
         Return False
