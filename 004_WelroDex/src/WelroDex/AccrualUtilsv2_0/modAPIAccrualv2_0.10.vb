@@ -54,7 +54,7 @@ Partial Public Module modAPIAccrualv2_0
                     ' An empty accrual list for this staff member adds no adjustments.
                     For AANHIdx As Integer = 0 To GetAdjustmentCount(sts) - 1
                         If IsWorkedBasis OrElse IsFixedWeeksBasis Then
-                            If Acc.MaxMins <> 0 AndAlso Not (AANH > Acc.MaxMins) Then Continue For
+                            If Acc.MaxMins <> 0 AndAlso AANH >= Acc.MaxMins Then Continue For
                         End If
 
                         Dim AANHItem As clSubmitted.clAPIAccrual = sts(AANHIdx)
