@@ -115,9 +115,9 @@ Partial Public Module modAPIAccrualv2_0
                                                 If bTypeDay OrElse bTypeWeek Then
                                                     'Find total number of days worked:
                                                     Dim dayCount As Integer = 0
-                                                    ' Counts every day in the row on which the role has
-                                                    ' minutes, with no DayIndex limit.
-                                                    For d As Integer = 0 To row.Days.Count - 1
+                                                    ' Counts every counted day on which the role has
+                                                    ' minutes, up to DayIndex as above.
+                                                    For d As Integer = 0 To If(DayIndex = -1, row.Days.Count - 1, DayIndex)
                                                         If row.Days(d).RoleMinutes(.Name, .InOT) > 0 Then
                                                             dayCount += 1
                                                         End If
@@ -133,13 +133,14 @@ Partial Public Module modAPIAccrualv2_0
                                             End If
                                             AddAdjustment(acrUse, sid, .Accrue, False, accrueAmount, dateUse, "sys_Publish, roster", False, tEndDate.Date, bTypeDay, bTypeWeek)
                                             ' Only deducting roles are recorded here, as unscaled
-                                            ' minutes per accrual. They feed the "taken" text in
+                                            ' minutes per accrual, or as the day or week amount for
+                                            ' those bases. They feed the "taken" text in
                                             ' the messages below.
                                             If Not .AccrueAdd Then
                                                 If roleAdjs.ContainsKey(.Accrue) Then
-                                                    roleAdjs(.Accrue) += RoleOfdMins
+                                                    roleAdjs(.Accrue) += If(bTypeDay OrElse bTypeWeek, accrueAmount, RoleOfdMins)
                                                 Else
-                                                    roleAdjs.Add(.Accrue, RoleOfdMins)
+                                                    roleAdjs.Add(.Accrue, If(bTypeDay OrElse bTypeWeek, accrueAmount, RoleOfdMins))
                                                 End If
                                             End If
                                         End If
@@ -176,7 +177,7 @@ Partial Public Module modAPIAccrualv2_0
                                         If usingAccrual Then
                                             ' Balance at the end of the day, read after this
                                             ' roster's adjustments were posted above.
-                                            Dim heaed As Single = GetHoursAtEndOfDay(stfUse.Items(s).StartDate, payUse.Groups(g).Accruals(gAccrInd), payUse.RoundAccrualsToDP, tStartDate.AddDays(DayIndex), acrUse.Items(aInd).Items(accrual))
+                                            Dim heaed As Single = GetHoursAtEndOfDay(stfUse.Items(s).StartDate, payUse.Groups(g).Accruals(gAccrInd), payUse.RoundAccrualsToDP, dateUse, acrUse.Items(aInd).Items(accrual))
                                             If heaed < 0 Then
                                                 'if heaed (Hours at end of day) < 0 then the accrual taken will take the balance into negative
                                                 Dim takenInRoster As Single = 0
