@@ -86,7 +86,7 @@ Partial Public Module modAPIAccrualv2_0
 
     ''' <summary>
     ''' Same steps as the overload above, but IsSetTo picks replace or add. Every other adjustment
-    ''' is added as its absolute value, so a negative entry still raises the total.
+    ''' is added with its sign, so a negative entry lowers the total.
     ''' </summary>
     Public Function GetHoursAtEndOfDay(EmpStartDateSet As Boolean, EmpStartDate As DateTime, Accrual As clGroups.clAccrual, payUse As clGroups.clPayGroup, AtDate As DateTime, Adjustments As List(Of ObsaTo.Core.AccrualAdjustment)) As Single
         Dim EndOfCurrentDay As New DateTime(AtDate.Year, AtDate.Month, AtDate.Day, 23, 59, 59)
@@ -115,7 +115,7 @@ Partial Public Module modAPIAccrualv2_0
             If (Adjust.IsSetTo) Then
                 RunningTotal = FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
             Else
-                RunningTotal += FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Math.Abs(Adjust.Minutes), Math.Abs(Adjust.Minutes) / 60))
+                RunningTotal += FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
             End If
 
             Adjust = Nothing
@@ -153,10 +153,11 @@ Partial Public Module modAPIAccrualv2_0
                 Dim _mult As Integer = If(accrual.Basis = 0, 7, 14)
                 ' Periods are counted from the start date. Weekly: a start on the 1st earns its
                 ' first credit when the 8th is on or before the end of atDate. Fortnightly:
-                ' isOddWeek starts False, so only every second pass credits. With a start on the
-                ' 1st, the pass starting on the 8th credits once the 22nd is reached.
+                ' isOddWeek starts True, so the first pass and every second pass after it credit.
+                ' With a start on the 1st, the pass starting on the 1st credits once the 15th is
+                ' reached.
                 Dim WeekGoing As DateTime = empStartDate.Date
-                Dim isOddWeek As Boolean = False
+                Dim isOddWeek As Boolean = True
 
                 If WeekGoing <= _LastMidnightBeforeToday Then
                     Do While WeekGoing <= _LastMidnightBeforeToday
@@ -216,11 +217,10 @@ Partial Public Module modAPIAccrualv2_0
 
                 If empStartDateSet Then
                     Dim YearGoing As DateTime = empStartDate.Date
-                    ' nowDate and RightNow come from the system clock, not atDate, so the result
-                    ' also depends on the day this runs. New DateTime throws if AccrueMonth and
-                    ' AccrueDay do not form a valid date in the current year.
-                    Dim nowDate As New DateTime(Now.Year, accrual.AccrueMonth, accrual.AccrueDay)
-                    Dim RightNow As DateTime = Now.Date
+                    ' nowDate and RightNow come from atDate. New DateTime throws if AccrueMonth and
+                    ' AccrueDay do not form a valid date in the year of atDate.
+                    Dim nowDate As New DateTime(atDate.Year, accrual.AccrueMonth, accrual.AccrueDay)
+                    Dim RightNow As DateTime = atDate.Date
                     Dim thisthisYearDate As New DateTime(YearGoing.Year, accrual.AccrueMonth, accrual.AccrueDay)
 
                     ' If our start date is odd then sift along to our first accurual based on our Accrue Date.
@@ -228,8 +228,8 @@ Partial Public Module modAPIAccrualv2_0
                     If diff < 0 Then
                         YearGoing = YearGoing.AddYears(1)
                     End If
-                    ' One credit is given for each year before the current calendar year. The
-                    ' current year is handled after the loop.
+                    ' One credit is given for each year before the year of atDate. That year is
+                    ' handled after the loop.
                     Do While YearGoing.Year < RightNow.Year
 
                         ' Check the completion date for this period
@@ -269,10 +269,10 @@ Partial Public Module modAPIAccrualv2_0
 
                         ' Values on this basis are added without dividing by 60. Example: start 1
                         ' Jan 2020 gives an AccrueDate of 1 Jul 2020. An atDate of 1 Jul 2022
-                        ' gives the first credit, then 730 and 365 days give two more, so 3
-                        ' credits in all. The latest adjustment date does not hold back any credit
-                        ' here.
-                        Do While DateDiff(DateInterval.Day, AccrueDate.Date, EndOfCurrentDay.Date) >= 365
+                        ' gives the first credit, then the anniversaries on 1 Jul 2021 and 1 Jul
+                        ' 2022 give two more, so 3 credits in all. The latest adjustment date does
+                        ' not hold back any credit here.
+                        Do While AccrueDate.AddYears(1).Date <= EndOfCurrentDay.Date
                             AccrueDate = AccrueDate.AddYears(1)
                             RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
                         Loop
@@ -382,7 +382,7 @@ Partial Public Module modAPIAccrualv2_0
                     aAdjust.Effective = New DateTime(aAdjust.Effective.Year, aAdjust.Effective.Month, aAdjust.Effective.Day, 23, 59, 59)
                 End If
                 ' Set the Last year Accrue date to this Adjustment date.
-                If FirstCurrentYearAdjustmentEffectiveDate.HasValue = False OrElse (FirstCurrentYearAdjustmentEffectiveDate.Value < aAdjust.Effective AndAlso aAdjust.Effective.Date <= AtDate.Date) Then
+                If aAdjust.Effective.Date <= AtDate.Date AndAlso (FirstCurrentYearAdjustmentEffectiveDate.HasValue = False OrElse FirstCurrentYearAdjustmentEffectiveDate.Value < aAdjust.Effective) Then
                     FirstCurrentYearAdjustmentEffectiveDate = aAdjust.Effective
                     aList.Clear()
                 End If
@@ -474,8 +474,8 @@ Partial Public Module modAPIAccrualv2_0
             Case Core.AccrualBasis.accrue_fixed_hours_per_year_worked_from_date
                 If empStartDate.Set Then
                     Dim YearGoing As DateTime = empStartDate.Value.Date
-                    Dim nowDate As New DateTime(Now.Year, accrual.AccrueMonth, accrual.AccrueDay)
-                    Dim RightNow As DateTime = Now.Date
+                    Dim nowDate As New DateTime(atDate.Year, accrual.AccrueMonth, accrual.AccrueDay)
+                    Dim RightNow As DateTime = atDate.Date
                     Dim thisthisYearDate As New DateTime(YearGoing.Year, accrual.AccrueMonth, accrual.AccrueDay)
                     Dim diff = DateDiff(DateInterval.Day, YearGoing, thisthisYearDate)
                     If diff < 0 Then
