@@ -103,7 +103,7 @@ Partial Public Module modAPIAccrualv2_0
 #Region "set accrual balances"
     Private Function SetBalances(CallerFunc As _comodLockForm.delUpdatePercentage, _P As AccrualListResult) As AccrualListResult
         Dim result As New AccrualListResult
-        result.IsActive = _P.Api.SetAccrualBalances(_comodMain.GetAuditDescription(), _P.PayGroupName, _P.StartDate, _P.SiteBalances, result.StaffCodes, _P.SiteName)
+        result.IsActive = _P.Api.SetAccrualBalances(_comodMain.GetAuditDescription(), _P.PayGroupName, _P.StartDate, _P.SiteBalances, result.StaffCodes, result.SiteName)
         Return result
     End Function
 #End Region
