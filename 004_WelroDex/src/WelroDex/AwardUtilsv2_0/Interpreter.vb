@@ -105,7 +105,7 @@ Partial Public Module modAPIAwardv2_0
                                 mins = DayPaySpread.Days(i).MinutesInARole()
                             End If
                             If mins > hours Then
-                                diff = mins - hours
+                                diff += mins - hours
                                 l_out(0).Scores(i) = 0
                             Else
                                 l_out(0).Scores(i) = hours - mins
@@ -134,7 +134,7 @@ Partial Public Module modAPIAwardv2_0
                 Else
 
                     For i = 0 To If(i_NoSpan, 6, 13)
-                        l_out(0).Scores(i) = s.ManualMins(ConvertDayIndexToMondayBasedDayIndex(GetGarviDexSettings().StartingWeekDayIndex, i))
+                        l_out(0).Scores(i) = s.ManualMins(ConvertDayIndexToMondayBasedDayIndex(GetGarviDexSettings().StartingWeekDayIndex, i) + If(i > 6, 7, 0))
                     Next
                 End If
 
