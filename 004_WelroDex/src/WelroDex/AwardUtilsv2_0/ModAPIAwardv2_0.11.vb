@@ -26,6 +26,7 @@ Partial Public Module modAPIAwardv2_0
             If Roles IsNot Nothing Then
                 All_Used_Roles.AddRange(Roles)
             End If
+            Dim hasRoles As Boolean = Roles IsNot Nothing
             If Roles Is Nothing Then
                 Roles = New List(Of String)
             End If
@@ -40,7 +41,7 @@ Partial Public Module modAPIAwardv2_0
             End If
 
             If PaySpread IsNot Nothing Then
-                If Roles IsNot Nothing OrElse IsOverTime = True Then
+                If hasRoles OrElse IsOverTime = True Then
                     MinutesToUse = PaySpread.MinutesNotInARole
                     daysWorkedCount = PaySpread.DaysWithAtLeastOneSplitNotInARole
                     ' When no time falls outside a role, the role minutes and role days are used
