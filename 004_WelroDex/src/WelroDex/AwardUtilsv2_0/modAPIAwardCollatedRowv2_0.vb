@@ -1111,7 +1111,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                     If ThisDayMinutes > 0 Then
                                         InMinimumTimeOTMinutes += ThisDayMinutes
                                         If ActuallyDoMarking Then
-                                            SplitShiftToMarkAsOT(i, MinimumTime, ThisDayMinutes)
+                                            SplitShiftToMarkAsOT(i, If(s.StartTime > MinimumTime, s.StartTime, MinimumTime), ThisDayMinutes)
                                         End If
                                     End If
                                 Else
@@ -1298,7 +1298,7 @@ Public Module modAPIAwardCollatedRowv2_0
                                 newOpt.Val = 0
                                 If OptAllowAugment.Ptype = AllowancePromptType.Duration Then
                                     newOpt.Val = (NonOTSplit.EndTime - NonOTSplit.StartTime).TotalMinutes
-                                    SplitWithinOTHours.Opt(i).Val = (SplitWithinOTHours.EndTime - SplitWithinOTHours.StartTime).TotalMinutes
+                                    SplitWithinOTHours.Opt(i).Val = (NonOTSplit.StartTime - SplitWithinOTHours.StartTime).TotalMinutes
                                 End If
                                 NonOTSplit.Opt.Add(newOpt)
                             End If
