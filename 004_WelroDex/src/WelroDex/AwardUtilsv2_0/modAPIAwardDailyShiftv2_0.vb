@@ -422,7 +422,11 @@ Namespace WelroDex.AwardUtilsv2_0
                     End If
                 Next
 
-                rawMinutes.Add(New RawMinute(Split.Role, (Split.EndTime - Split.StartTime).TotalMinutes))
+                Dim NewRaw As New RawMinute(Split.Role, (Split.EndTime - Split.StartTime).TotalMinutes)
+                If CameFromPreviousDay Then
+                    NewRaw.MinutesFromPreviousDay = NewRaw.Minutes
+                End If
+                rawMinutes.Add(NewRaw)
             End Sub
 
         End Class
@@ -460,6 +464,8 @@ Namespace WelroDex.AwardUtilsv2_0
 
                 Me.Department = Department
                 Me.Role = Role
+
+                Me.Opt = OptAllow
             End Sub
 
         End Class
@@ -529,9 +535,9 @@ Namespace WelroDex.AwardUtilsv2_0
                             Else
                                 Dim PrevDaySplitLst As New Core.APIIDList(Of Core.Timesheet.Split)
                                 If Row.Days(ctr - 1).Shift IsNot Nothing Then
-                                    ' The previous day's splits are passed as stored, not through
-                                    ' KillZeroLengthSplitsAndExcludedRoles.
-                                    PrevDaySplitLst = Row.Days(ctr - 1).Shift.Splits
+                                    ' The previous day's splits are passed through
+                                    ' KillZeroLengthSplitsAndExcludedRoles, like the other days.
+                                    PrevDaySplitLst = KillZeroLengthSplitsAndExcludedRoles(Row.Days(ctr - 1).Shift.Splits, RolesToExcludeFromExceptions)
                                 End If
 
                                 ShiftListToUse(ctr) = GetShiftDetailsFromSplitDetails(BusinessHours, SplitBreakDifferential, CurDate, KillZeroLengthSplitsAndExcludedRoles(Row.Days(ctr).Shift.Splits, RolesToExcludeFromExceptions), PrevDaySplitLst, NextDaySplitLst)
