@@ -157,6 +157,7 @@ Public Module modAPIAwardPaySpreadv2_0
                         For Shift = 0 To TimesheetDay.Shifts.Count - 1
                             Dim SplitToProcess = TimesheetDay.Shifts(Shift)
                             Dim StaffCode = SplitToProcess.StaffCode
+                            If OnlyForStaffCode <> "" AndAlso StaffCode <> OnlyForStaffCode Then Continue For
 
                             'Check if this staff member has been shifted by ALL of the departments they are scheduled to work in in the roster:
 
@@ -195,6 +196,7 @@ Public Module modAPIAwardPaySpreadv2_0
                         Next
                         'PASS 2B: Roster: insert any rostered hours into positions not shifted in the timesheet
                         For Each StaffCode In RosterHoursNotInARole.Keys
+                            If OnlyForStaffCode <> "" AndAlso StaffCode <> OnlyForStaffCode Then Continue For
                             ' Every staff left here had roster hours not replaced by the
                             ' timesheet, including roster-only staff with no timesheet shift.
                             Dim NewStaffRow = Rows.AddIfNew(StaffCode)
@@ -208,6 +210,7 @@ Public Module modAPIAwardPaySpreadv2_0
                         If Roster IsNot Nothing Then
                             For Shift = 0 To Roster.Days(DateToShow).Shifts.Count - 1
                                 Dim StaffCode = Roster.Days(DateToShow).Shifts(Shift).StaffCode
+                                If OnlyForStaffCode <> "" AndAlso StaffCode <> OnlyForStaffCode Then Continue For
 
                                 For Split = 0 To Roster.Days(DateToShow).Shifts(Shift).Splits.Count - 1
                                     If (Roster.Days(DateToShow).Shifts(Shift).Splits(Split).EndTime - Roster.Days(DateToShow).Shifts(Shift).Splits(Split).StartTime).TotalMinutes > 0 Then
@@ -678,13 +681,13 @@ Public Module modAPIAwardPaySpreadv2_0
                 Next Split
             End Function
             ''' <summary>
-            ''' Counts blank-role splits and splits whose role is not in ExceptForRoles, the same
-            ''' filter as MinutesExcept; only the excluded roles are left out.
+            ''' Counts blank-role splits and splits whose role is in ExceptForRoles, the
+            ''' complement of RoleMinutes(ExceptForRoles).
             ''' </summary>
             Public Function MinutesNotInARole(ByVal ExceptForRoles As List(Of String)) As Integer
                 MinutesNotInARole = 0
                 For Split = 0 To Me.Splits.Count - 1
-                    If Me.Splits(Split).RoleType = "" OrElse Not ExceptForRoles.Contains(Me.Splits(Split).RoleType) Then
+                    If Me.Splits(Split).RoleType = "" OrElse ExceptForRoles.Contains(Me.Splits(Split).RoleType) Then
                         MinutesNotInARole += (Me.Splits(Split).EndTime - Me.Splits(Split).StartTime).TotalMinutes
                     End If
                 Next Split
