@@ -132,9 +132,9 @@ Namespace WelroDex.AwardUtilsv2_0
                                 For SplitNo = 0 To day_collated.Days(DayNo).Shift.Splits.Count - 1
                                     If day_collated.Days(DayNo).Shift.Splits(SplitNo).Role = Calc.Col Then
                                         For Col = 0 To _timesheet.PayGroups.Columns.Count - 1
-                                            ' This test has no Cols2 or manual check, so those
-                                            ' columns are cleared here as well.
-                                            If Not Calc.Cols.Contains(_timesheet.PayGroups.Columns(Col).Name) Then
+                                            ' Cols2 columns and manual columns are left as
+                                            ' they are.
+                                            If Not Calc.Cols.Contains(_timesheet.PayGroups.Columns(Col).Name) AndAlso Not Calc.Cols2.Contains(_timesheet.PayGroups.Columns(Col).Name) AndAlso Not _timesheet.PayGroups.Columns(Col).IsManual Then
                                                 modAPISplit.ClearPayMinutes(day_collated.Days(DayNo).Shift.Splits(SplitNo), Col)
                                             End If
                                         Next
@@ -189,17 +189,14 @@ Namespace WelroDex.AwardUtilsv2_0
                                             If Not Calc.Cols.Contains(_timesheet.PayGroups.Columns(Col).Name) AndAlso Not Calc.Cols2.Contains(_timesheet.PayGroups.Columns(Col).Name) Then
                                                 col_header = day_collated.Days(DayNo).Shift.Splits(SplitNo).TSColumns(Col)
 
-                                                For Span = 0 To col_header.Spans.Count - 1
-                                                    ' The multiplier depends on the column and the
-                                                    ' customised award only, so it is the same on every
-                                                    ' pass for this column.
-                                                    mult = GetMultiplier(_timesheet.PayGroups.Columns(Col), CustAward)
-                                                    ' The values are scaled in thousandths, and CLng
-                                                    ' rounds each result back to a whole Long.
-                                                    col_header.BeforeBonusCentsTimes1000 = CLng(col_header.BeforeBonusCentsTimes1000 / mult * (mult - 1.0F))
-                                                    col_header.BonusCentsTimes1000 = CLng(col_header.BonusCentsTimes1000 / mult * (mult - 1.0F))
-                                                    col_header.MinsNoSpanTimes1000 = CLng(col_header.MinsNoSpanTimes1000 / mult * (mult - 1.0F))
-                                                Next
+                                                ' The multiplier depends on the column and the
+                                                ' customised award only.
+                                                mult = GetMultiplier(_timesheet.PayGroups.Columns(Col), CustAward)
+                                                ' The values are scaled in thousandths, and CLng
+                                                ' rounds each result back to a whole Long.
+                                                col_header.BeforeBonusCentsTimes1000 = CLng(col_header.BeforeBonusCentsTimes1000 / mult * (mult - 1.0F))
+                                                col_header.BonusCentsTimes1000 = CLng(col_header.BonusCentsTimes1000 / mult * (mult - 1.0F))
+                                                col_header.MinsNoSpanTimes1000 = CLng(col_header.MinsNoSpanTimes1000 / mult * (mult - 1.0F))
 
                                                 col_header = Nothing
                                             End If
