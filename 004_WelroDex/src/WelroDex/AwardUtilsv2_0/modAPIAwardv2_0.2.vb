@@ -133,7 +133,7 @@ Partial Public Module modAPIAwardv2_0
             If GetGarviDexSettings.Custom.UsesOptAllow Then
                 Try
                     If useSiteAllowances Then
-                        AllowanceHelpers.AllowanceUtils.ToLibraryDictionary(GetSiteSettings.OptAllow)
+                        _timesheet.OptAllow = AllowanceHelpers.AllowanceUtils.ToLibraryDictionary(GetSiteSettings.OptAllow)
                     Else
                         ' When the timesheet has no allowances of its own, it is seeded from the
                         ' site settings, so the copy below has something to read.
