@@ -268,8 +268,8 @@ Namespace WelroDex.AwardUtilsv2_0
                 sumMins = 0
                 If cr2w IsNot Nothing Then
                     ' Carry-in comes from the tail of the 2-week row. Example: with index 3, days
-                    ' 9 to 13 are summed and count against days 0 to 2 of this row.
-                    For iday = 6 + grp.OT.CalcOTFromDayIndex To 13
+                    ' 10 to 13 are summed and count against days 0 to 2 of this row.
+                    For iday = 7 + grp.OT.CalcOTFromDayIndex To 13
                         sumMins += cr2w.Days(iday).TotalMinutes(roleNamesThatCount, False)
                     Next
                 End If
