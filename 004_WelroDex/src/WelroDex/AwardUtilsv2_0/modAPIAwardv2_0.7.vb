@@ -19,7 +19,7 @@ Partial Public Module modAPIAwardv2_0
                         If _role.AltMappings(j).OrigCol = _rule.Col Then
                             _rule.Col = _role.AltMappings(j).NewCol
                         End If
-                        For k As Integer = 0 To _rule.Excep.Count - 1
+                        For k As Integer = 0 To If(_rule.Excep Is Nothing, -1, _rule.Excep.Count - 1)
                             If _rule.Excep(k).Col = _role.AltMappings(j).OrigCol Then
                                 _rule.Excep(k).Col = _role.AltMappings(j).NewCol
                             End If
