@@ -159,6 +159,7 @@ Public Class clDB_Saasu
         Employees = New List(Of RosterWebSync.RosterEntry)
         CoFile = ""
         Me.UserID = UserID
+        Me.IsWeekly = IsWeekly
         ' The company file must be resolved before the employee list can be fetched from it.
         If GetCompanyFileForMapping(wlForm, Mappings, SiteName, CoFile) = False Then Return False
         If RosterWebSync.FetchAllRecords(wlForm, Me.UserID, CoFile, Employees, outError) = False Then Return False
