@@ -7,11 +7,10 @@ Namespace WelroDex
 Public Class ClickSend
 
     ''' <summary>
-    ''' These are Shared, so each new ClickSend overwrites them. Every instance then sends the
-    ''' credentials of the last one constructed.
+    ''' Each ClickSend keeps its own credentials, and its requests send them.
     ''' </summary>
-    Private Shared Username As String
-    Private Shared APIKey As String
+    Private Username As String
+    Private APIKey As String
 
     Public Accounts As AccountsDetail
     Public SMS As SMSDetail
@@ -19,14 +18,16 @@ Public Class ClickSend
     Public Sub New(ByVal Username As String, ByVal APIKey As String)
 
         Accounts = New AccountsDetail
+        Accounts.Owner = Me
         SMS = New SMSDetail
+        SMS.Owner = Me
 
-        ClickSend.Username = Username
-        ClickSend.APIKey = APIKey
+        Me.Username = Username
+        Me.APIKey = APIKey
 
     End Sub
 
-    Private Shared Function CreateRequest(ByVal URL As String) As HttpWebRequest
+    Private Function CreateRequest(ByVal URL As String) As HttpWebRequest
 
         Dim BdB64 As String
         Dim binaryData() As Byte = Encoding.UTF8.GetBytes(Username & ":" & APIKey)
@@ -40,7 +41,7 @@ Public Class ClickSend
 
     End Function
 
-    Private Shared Function CreateRequestPut(ByVal URL As String) As HttpWebRequest
+    Private Function CreateRequestPut(ByVal URL As String) As HttpWebRequest
 
         Dim BdB64 As String
         Dim binaryData() As Byte = Encoding.UTF8.GetBytes(Username & ":" & APIKey)
@@ -54,7 +55,7 @@ Public Class ClickSend
 
     End Function
 
-    Private Shared Function CreateRequestPostBody(ByVal URL As String, ByVal Body As String) As HttpWebRequest
+    Private Function CreateRequestPostBody(ByVal URL As String, ByVal Body As String) As HttpWebRequest
 
         Dim BdB64 As String
         Dim binaryData() As Byte = Encoding.UTF8.GetBytes(Username & ":" & APIKey)
@@ -132,7 +133,7 @@ Public Class ClickSend
         Return False
     End Function
 
-    Private Shared Function GetMessagesBetween(ByRef outMessages As JSONParser.JSONArray, ByRef outError As String, _
+    Private Function GetMessagesBetween(ByRef outMessages As JSONParser.JSONArray, ByRef outError As String, _
                                                ByVal FromDate As Date, ByVal ToDate As Date) As Boolean
 
         ' Time stamps are UNIX time stamps (seconds since 1970)
@@ -170,11 +171,13 @@ Public Class ClickSend
 
     Public Class AccountsDetail
 
+        Friend Owner As ClickSend
+
         Public Function GetUsage(ByVal Year As Integer, ByVal Month As Integer, ByRef outUsage As List(Of _Usage), _
                                  ByRef outError As String) As Boolean
 
             ' Month is not zero-padded, so month 3 produces "-3.json".
-            Dim hRequest As HttpWebRequest = CreateRequest("rest.clicksend.com/v3/accounts/daily-usage/" & Year & "-" & Month & ".json")
+            Dim hRequest As HttpWebRequest = Owner.CreateRequest("rest.clicksend.com/v3/accounts/daily-usage/" & Year & "-" & Month & ".json")
 
             Dim jrc As JSONParser.JSONObject = Nothing
             If Not ClickSend.GetResponse(hRequest, jrc, outError) Then Return False
@@ -196,7 +199,7 @@ Public Class ClickSend
                                     ByRef outError As String) As Boolean
 
             Dim jr As New JSONParser.JSONArray
-            If Not ClickSend.GetMessagesBetween(jr, outError, FromDate, ToDate) Then Return False
+            If Not Owner.GetMessagesBetween(jr, outError, FromDate, ToDate) Then Return False
 
             outHistory = New List(Of _History)
             For i As Integer = 0 To jr.Count - 1
@@ -215,7 +218,7 @@ Public Class ClickSend
 
         Public Function List(ByRef outAccounts As List(Of _Account), ByRef outError As String) As Boolean
 
-            Dim hRequest As HttpWebRequest = ClickSend.CreateRequest("rest.clicksend.com/v3/accounts/users.json")
+            Dim hRequest As HttpWebRequest = Owner.CreateRequest("rest.clicksend.com/v3/accounts/users.json")
             Dim jrc As JSONParser.JSONObject = Nothing
             If Not ClickSend.GetResponse(hRequest, jrc, outError) Then Return False
             ' As in GetUsage, the account list is the nested "data" array.
@@ -246,7 +249,7 @@ Public Class ClickSend
                 "" & Chr(34) & "last_name" & Chr(34) & ":" & Chr(34) & modJSONParser.EscapeJSONStringValue(LastName) & Chr(34) & _
             "}"
 
-            Dim hRequest As HttpWebRequest = ClickSend.CreateRequestPostBody("rest.clicksend.com/v3/accounts/users.json", JsonBody)
+            Dim hRequest As HttpWebRequest = Owner.CreateRequestPostBody("rest.clicksend.com/v3/accounts/users.json", JsonBody)
             Dim jr As JSONParser.JSONObject = Nothing
             If Not ClickSend.GetResponse(hRequest, jr, outError) Then Return False
             ' A response without user_id throws on CLng rather than returning False.
@@ -258,6 +261,8 @@ Public Class ClickSend
     End Class
 
     Public Class SMSDetail
+
+        Friend Owner As ClickSend
 
         Public Function SendAndReplyToEmail(ByVal Messages As List(Of SMSMessage), ByVal ReplyToEmail As String, _
                                 ByRef outFailedToSend As List(Of SMSResult), ByRef outError As String) As Boolean
@@ -294,7 +299,7 @@ Public Class ClickSend
                             """,""custom_string"":""" & i & """}")
             Next
             dSms.Append("]}")
-            Dim hRequest As HttpWebRequest = ClickSend.CreateRequestPostBody("rest.clicksend.com/v3/sms/send", dSms.ToString)
+            Dim hRequest As HttpWebRequest = Owner.CreateRequestPostBody("rest.clicksend.com/v3/sms/send", dSms.ToString)
             Dim jr As JSONParser.JSONObject = Nothing
             If Not ClickSend.GetResponse(hRequest, jr, outError) Then Return False
             Return AnalyseSendResponse(Messages, jr, outFailedToSend, outError)
@@ -328,7 +333,7 @@ Public Class ClickSend
                             ByVal FromDate As Date, ByVal ToDate As Date) As Boolean
 
             Dim ja As New JSONParser.JSONArray
-            If Not ClickSend.GetMessagesBetween(ja, outError, FromDate, ToDate) Then Return False
+            If Not Owner.GetMessagesBetween(ja, outError, FromDate, ToDate) Then Return False
             outReplies = New List(Of SMSReply)
             For i As Integer = 0 To ja.Count - 1
                 Dim jo As JSONParser.JSONObject = ja(i).ObjVal
@@ -352,7 +357,7 @@ Public Class ClickSend
             Dim Result As Boolean = True
             ' The loop runs backwards so RemoveAt does not shift the entries still to be visited.
             For i As Integer = Replies.Count - 1 To 0 Step -1
-                Dim hRequest As HttpWebRequest = ClickSend.CreateRequestPut("" & Replies(i).MessageId)
+                Dim hRequest As HttpWebRequest = Owner.CreateRequestPut("" & Replies(i).MessageId)
                 Dim jr As JSONParser.JSONObject = Nothing
                 Dim ErrorText As String = ""
                 ' Each reply gets its own PUT. One failure does not stop the rest from being
@@ -371,7 +376,7 @@ Public Class ClickSend
 
         Public Function MarkAllAsPolled(ByRef outError As String) As Boolean
 
-            Dim hRequest As HttpWebRequest = ClickSend.CreateRequestPut("")
+            Dim hRequest As HttpWebRequest = Owner.CreateRequestPut("")
             Dim jr As JSONParser.JSONObject = Nothing
             If Not ClickSend.GetResponse(hRequest, jr, outError) Then Return False
             Return True
@@ -435,7 +440,7 @@ Public Class ClickSend
                 If UnCommitted.Length Mod 153 = 0 Then
                     Me.UsageCount = CInt(UnCommitted.Length / 153)
                 Else
-                    sm_length = CSng(Message.Length / 153)
+                    sm_length = CSng(UnCommitted.Length / 153)
                     Me.UsageCount = CInt(Math.Truncate(sm_length) + 1)
                 End If
 
