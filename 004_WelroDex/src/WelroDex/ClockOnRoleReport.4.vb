@@ -363,20 +363,18 @@ Namespace WelroDex
                                         End If
                                         outText = String.Concat(outText, CStr(GetResourceText(24932)), entry.ClockTimes(timeIndex + 1).Time.Minute.ToString())
                                         ' If the in hour is greater than the out hour, the pair
-                                        ' crosses midnight. The in time is then dated workDate and
+                                        ' crosses midnight. The in time is then dated entryDate and
                                         ' the out time the following day. For example, in 22:0 and
                                         ' out 6:0 become two dated texts 480 minutes apart. When
                                         ' the pair does not cross midnight, both texts stay
                                         ' undated.
                                         If ParseNumber(CType(SplitText(inText, New Char() {":"c}), Object())(0)) > ParseNumber(CType(SplitText(outText, New Char() {":"c}), Object())(0)) Then
-                                            inText = String.Concat(CStr(FormatValue(workDate, StringTable.StringTable.GetMessageText(496020))), CStr(GetResourceText(4832)), inText)
-                                            outText = String.Concat(CStr(FormatValue(AddDateInterval(DateInterval.Day, 1, workDate), StringTable.StringTable.GetMessageText(496020))), CStr(GetResourceText(4832)), outText)
+                                            inText = String.Concat(CStr(FormatValue(entryDate, StringTable.StringTable.GetMessageText(496020))), CStr(GetResourceText(4832)), inText)
+                                            outText = String.Concat(CStr(FormatValue(AddDateInterval(DateInterval.Day, 1, entryDate), StringTable.StringTable.GetMessageText(496020))), CStr(GetResourceText(4832)), outText)
                                         End If
-                                        ' minutesWorked is reset to 0 only once per entry at 269.
-                                        ' Each in/out pair adds its minutes to it, so every row
-                                        ' added for the entry carries the running total up to that
-                                        ' pair.
-                                        minutesWorked += GetDateDifference(DateInterval.Minute, CDate(inText), CDate(outText), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                                        ' minutesWorked is set from each in/out pair, so every row
+                                        ' added for the entry carries only that pair's minutes.
+                                        minutesWorked = GetDateDifference(DateInterval.Minute, CDate(inText), CDate(outText), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                                         inTime = inText
                                         outTime = outText
                                         keyPrefix = App.RosterHelpers.DefaultSiteName
