@@ -15,7 +15,7 @@ Partial Public Class ClockOnRoleReport
             If SelectedItems.Count > 0 Then
                 curFilter = ""
                 For Each dep As String In SelectedItems
-                    curFilter = curFilter & " Department = '" & dep & "' OR"
+                    curFilter = curFilter & " Department = '" & dep.Replace("'", "''") & "' OR"
                 Next
                 ' Cuts the trailing " OR" (3 characters). For items A and B, " Department = 'A' OR
                 ' Department = 'B' OR" becomes " Department = 'A' OR Department = 'B'".
@@ -24,7 +24,7 @@ Partial Public Class ClockOnRoleReport
             End If
             ' Subtotal groups runs of adjacent equal values, so the view must be sorted by the
             ' grouped columns in subtotal-level order.
-            curView.Sort = "ContractorID, Department Asc"
+            curView.Sort = "Department, ContractorID Asc"
         Else
             curView.Sort = "Department,  ContractorID Asc"
         End If
