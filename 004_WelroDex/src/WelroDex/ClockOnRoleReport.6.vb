@@ -144,6 +144,8 @@ Partial Public Class ClockOnRoleReport
         ' Nothing on the grid changes if the dialog is cancelled.
         If Pdialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
+            Ct.PrintParameters.PrintDocument.PrinterSettings = Pdialog.PrinterSettings
+
             ' Hidden before printing so that ExtendLastCol below stretches the last real column to
             ' the page width.
             Ct.Cols(Ct.Cols.Count - 1).Visible = False
