@@ -43,7 +43,7 @@ Partial Public Class ClockOnRoleReport
             grdExceptions.DataSource = Nothing
             ' Leaves only the first row, so the grid stays empty when no rows match.
             grdExceptions.Rows.Count = 1
-            Dim rows() As DataRow = _reportTable.Select(StringTable.StringTable.GetMessageText(497130) & cmbStaffList.Text & StringTable.StringTable.GetMessageText(497162))
+            Dim rows() As DataRow = _reportTable.Select(StringTable.StringTable.GetMessageText(497130) & cmbStaffList.Text.Replace("'", "''") & StringTable.StringTable.GetMessageText(497162))
             ' CopyToDataTable throws on an empty sequence, so it is only called when rows matched.
             If rows.Length > 0 Then
                 Dim filtered As New DataTable
@@ -62,7 +62,7 @@ Partial Public Class ClockOnRoleReport
             Else
                 grdExceptions.DataSource = Nothing
                 grdExceptions.Rows.Count = 1
-                Dim rows() As DataRow = _reportTable.Select(StringTable.StringTable.GetMessageText(497130) & cmbStaffList.Text & StringTable.StringTable.GetMessageText(497162))
+                Dim rows() As DataRow = _reportTable.Select(StringTable.StringTable.GetMessageText(497130) & cmbStaffList.Text.Replace("'", "''") & StringTable.StringTable.GetMessageText(497162))
                 If rows.Length > 0 Then
                     Dim filtered As New DataTable
                     filtered = rows.CopyToDataTable()
