@@ -182,11 +182,17 @@ Namespace WelroDex.ClockTimeUtilsv2_0
                       End Function, ThisRequest, "", "", Nothing, ReEnableControlsOnSuccess, SuppressAllErrorMessages)
             If ThisReturn IsNot Nothing Then
                 If ThisReturn.UpdateSucceeded Then
+                    Dim RefreshReadFailed As Boolean = False
                     If RefreshLocalCopies Then
                         If ThisReturn.LocalCopy.RefreshFailed Then
                             'this refresh went wrong
                             'lets refresh again
-                            If Not SuppressAllErrorMessages AndAlso PromptForRetry(Form, ThisReturn.LocalCopy.FailReason) Then
+                            If SuppressAllErrorMessages Then
+                                If Not Read(Form, SiteName, StartDate, ChangedClockTimes.EndDate, OrigClockTimes, ChangedClockTimes, ReEnableControlsOnSuccess, True) Then
+                                    outError = "Refreshing Local Copy failed. " & ThisReturn.LocalCopy.FailReason
+                                    RefreshReadFailed = True
+                                End If
+                            ElseIf PromptForRetry(Form, ThisReturn.LocalCopy.FailReason) Then
                                 Do
                                     ' This re-reads up to ChangedClockTimes.EndDate. On success,
                                     ' both ByRef copies are replaced with fresh server data. The
@@ -218,7 +224,7 @@ Namespace WelroDex.ClockTimeUtilsv2_0
                         If Not SuppressAllErrorMessages Then
                             MessageBox.modMessageBox.Show(Form, stError, My.Application.Info.AssemblyName)
                         End If
-                        outError = stError
+                        outError = If(RefreshReadFailed, outError & vbCrLf, "") & stError
                     End If
                     Write = True
                 Else
@@ -268,25 +274,27 @@ Namespace WelroDex.ClockTimeUtilsv2_0
                     ' This overload always asks for a refresh. If that refresh fails, it re-reads
                     ' once without prompting, and any read error is prefixed so the caller can
                     ' tell it came from the refresh.
+                    Dim RefreshReadFailed As Boolean = False
                     If ThisReturn.LocalCopy.RefreshFailed Then
                         'this refresh went wrong
                         'lets refresh again
                         If Not Read(WL, SiteName, StartDate, ChangedClockTimes.EndDate, OrigClockTimes, ChangedClockTimes, outError) Then
                             outError = "Refreshing Local Copy failed. " & outError
+                            RefreshReadFailed = True
                         End If
                     Else
                         OrigClockTimes = ThisReturn.OrigClockTimes
                         ChangedClockTimes = ThisReturn.ChangedClockTimes
-                        ' Per-entry errors are only gathered on this branch. When the refresh
-                        ' fails, outError carries only the re-read's result.
-                        If ThisReturn.Errors.Count > 0 Then
-                            'local copies refreshed, writing block didn't fail, but error still returned
-                            Dim stError As String = ""
-                            For i = 0 To ThisReturn.Errors.Count - 1
-                                stError = stError & If(stError = "", "", vbCrLf) & ThisReturn.Errors(i)
-                            Next
-                            outError = stError
-                        End If
+                    End If
+                    ' Per-entry errors are gathered whether or not the refresh succeeded, after
+                    ' any re-read error.
+                    If ThisReturn.Errors.Count > 0 Then
+                        'writing block didn't fail, but error still returned
+                        Dim stError As String = ""
+                        For i = 0 To ThisReturn.Errors.Count - 1
+                            stError = stError & If(stError = "", "", vbCrLf) & ThisReturn.Errors(i)
+                        Next
+                        outError = If(RefreshReadFailed, outError & vbCrLf, "") & stError
                     End If
                     Write = True
                 Else
