@@ -218,7 +218,7 @@ Namespace WelroDex.Cloud.Session
 
         ''' <summary>
         ''' Compresses the ASCII bytes of JSON, encrypts them with the data or tracker key, and
-        ''' writes them to a ".tmp" file. The target is replaced from that file only when its
+        ''' writes them to a ".new" file. The target is replaced from that file only when its
         ''' contents differ.
         ''' </summary>
         Public Function WriteTheXML _
@@ -257,7 +257,7 @@ Namespace WelroDex.Cloud.Session
 
                 ' FileMode.Create truncates any temp file left by an earlier run. FileShare.Read
                 ' lets readers open it but blocks other writers.
-                fx = New FileStream(WholeFile + ".tmp", FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
+                fx = New FileStream(WholeFile + ".new", FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
 
                 Dim compressor As New Aced.Compression.AcedDeflator()
                 Dim unencryptedAndCompressedBytes() As Byte = _
@@ -291,15 +291,15 @@ Namespace WelroDex.Cloud.Session
                 Try
                     ' When FilesAreTheSame reports a match, nothing is copied and the result stays
                     ' False. A False result can mean unchanged content as well as a failure.
-                    If Not FilesAreTheSame(WholeFile, WholeFile + ".tmp") Then
-                        My.Computer.FileSystem.CopyFile(WholeFile + ".tmp", WholeFile, True)
+                    If Not FilesAreTheSame(WholeFile, WholeFile + ".new") Then
+                        My.Computer.FileSystem.CopyFile(WholeFile + ".new", WholeFile, True)
                         WriteTheXML = True
                     End If
                 Catch OurEx2 As Exception
                     MsgBox("Error reading: " & WholeFile & ": " & OurEx2.Message)
                 End Try
                 Try
-                    My.Computer.FileSystem.DeleteFile(WholeFile + ".tmp", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                    My.Computer.FileSystem.DeleteFile(WholeFile + ".new", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
                 Catch
                 End Try
             Catch OurEx As Exception
@@ -313,9 +313,9 @@ Namespace WelroDex.Cloud.Session
 
             ' This runs after both the success and the error paths, so no temp file is left behind
             ' when the copy fails.
-            If My.Computer.FileSystem.FileExists(WholeFile + ".tmp") Then
+            If My.Computer.FileSystem.FileExists(WholeFile + ".new") Then
                 Try
-                    My.Computer.FileSystem.DeleteFile(WholeFile + ".tmp", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                    My.Computer.FileSystem.DeleteFile(WholeFile + ".new", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
                 Catch
                 End Try
             End If
@@ -553,13 +553,10 @@ Namespace WelroDex.Cloud.Session
             ' Any conversion or date-range failure leaves fileTime as Nothing, which marks the
             ' name as unstamped.
             Try
-                fileTime = New System.DateTime( _
-                    CInt(stamp.Substring(0, 4)), _
-                    CInt(stamp.Substring(4, 2)), _
-                    CInt(stamp.Substring(6, 2)), _
-                    CInt(stamp.Substring(8, 2)), _
-                    CInt(stamp.Substring(10, 2)), _
-                    CInt(stamp.Substring(12)))
+                fileTime = System.DateTime.ParseExact( _
+                    stamp, _
+                    "'.+'yyMMddHHmmss", _
+                    System.Globalization.CultureInfo.InvariantCulture)
             Catch
             End Try
 
