@@ -33,6 +33,7 @@ Partial Public Class DepRoleLinkOnly
             .LargeImageList = ImageList1
             .SmallImageList = ImageList1
             .Columns.Clear()
+            .Groups.Clear()
 
             Gp = New System.Windows.Forms.ListViewGroup("Accessing", "Roles")
 
@@ -43,7 +44,7 @@ Partial Public Class DepRoleLinkOnly
             If UserView = tUserView.DepartmentTree Then
                 ' Quotes are doubled so the value can sit inside a quoted filter literal, e.g.
                 ' O'Neil becomes 'O''Neil'.
-                UsersList_dv.RowFilter = "DepId = '" & Replace(WhichOne, "'", "''") & "'"
+                UsersList_dv.RowFilter = "Department = '" & Replace(WhichOne, "'", "''") & "'"
                 Gp.Header = "Roles"
                 .Columns.Add("Role", 300, HorizontalAlignment.Left)
                 Gp2.Header = CStr(LoadResourceObject(308304)) & WhichOne
@@ -93,12 +94,12 @@ Partial Public Class DepRoleLinkOnly
 
             roleView_dv = ND.Select(GroupCom)
             For Each roleRow In roleView_dv
-                Gp2.Items.Add(roleRow("Role"))
+                Gp2.Items.Add(CStr(roleRow(0)))
             Next
 
             roleView_dv = ND.Select(Com)
             For Each roleRow In roleView_dv
-                Gp.Items.Add(roleRow("Role"))
+                Gp.Items.Add(CStr(roleRow(0)))
             Next
 
             .Groups.Add(Gp)
