@@ -54,10 +54,13 @@ Partial Public Class DepRoleLinkOnly
         End If
 
         If Action = tEditActions.Add Then
-            rw = _userTable.NewRow
-            rw.Item(0) = Dept
-            rw.Item(1) = Role
-            _userTable.Rows.Add(rw)
+            rw1 = _userTable.Select("Department='" & Replace(Dept, "'", "''") & "' and Allowance='" & Replace(Role, "'", "''") & "'")
+            If rw1.Length = 0 Then
+                rw = _userTable.NewRow
+                rw.Item(0) = Dept
+                rw.Item(1) = Role
+                _userTable.Rows.Add(rw)
+            End If
             AddRoleFromDepts(Dept, Role)
         Else
             ' Single quotes are doubled so a department or role name containing an apostrophe
