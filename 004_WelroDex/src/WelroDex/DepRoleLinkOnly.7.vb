@@ -142,10 +142,10 @@ Partial Public Class DepRoleLinkOnly
         SelectedNode = DepartmentTree2.SelectedNode
         ' Selecting a deeper node acts on its level-1 ancestor. Level 0 is the root and is
         ' rejected.
-        Do While SelectedNode.Level > 1
+        Do While SelectedNode IsNot Nothing AndAlso SelectedNode.Level > 1
             SelectedNode = SelectedNode.Parent
         Loop
-        If SelectedNode.Level = 0 Then
+        If SelectedNode Is Nothing OrElse SelectedNode.Level = 0 Then
             MessageBoxCompat.ShowMessage(Me, "No Department are Selected", MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
         End If
@@ -157,13 +157,13 @@ Partial Public Class DepRoleLinkOnly
         If UserView = tUserView.DepartmentTree Then
             DeptSelected = SelectedNode.Text
             For Each one In RoleListView.CheckedItems
-                RoleSelected = CStr(one.Current)
+                RoleSelected = CStr(one.Text)
                 LinkDeptRole(DeptSelected, RoleSelected, tEditActions.remove)
             Next
         Else
             RoleSelected = SelectedNode.Text
             For Each one In RoleListView.CheckedItems
-                DeptSelected = CStr(one.Current)
+                DeptSelected = CStr(one.Text)
                 LinkDeptRole(DeptSelected, RoleSelected, tEditActions.remove)
             Next
         End If
