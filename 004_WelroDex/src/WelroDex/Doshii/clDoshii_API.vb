@@ -224,11 +224,13 @@ Public Class clDoshii_API
                                         tax = tmpTax + APIData.rows(RowCount).items(ItemCount).taxes(TaxCount).value
                                     End If
                                 Next
-                                tips += CDbl(APIData.rows(RowCount).items(ItemCount).unitPrice)
+                            Next
+                            For TranCount As Integer = 0 To APIData.rows(RowCount).transactions.Count - 1
+                                tips += CDbl(APIData.rows(RowCount).transactions(TranCount).tip)
                             Next
                             Dim serviceCharge As Double = 0.0
                             For ServCount As Integer = 0 To APIData.rows(RowCount).surcounts.Count - 1
-                                serviceCharge = CDbl(APIData.rows(RowCount).surcounts(ServCount).value)
+                                serviceCharge += CDbl(APIData.rows(RowCount).surcounts(ServCount).value)
                             Next
                             If GetGrossProfit Then
                                 ' Amounts are summed in the service's minor units and divided by
@@ -406,11 +408,13 @@ Public Class clDoshii_API
                                         tax = tmpTax + APIData.rows(RowCount).items(ItemCount).taxes(TaxCount).value
                                     End If
                                 Next
-                                tips += CDbl(APIData.rows(RowCount).items(ItemCount).unitPrice)
+                            Next
+                            For TranCount As Integer = 0 To APIData.rows(RowCount).transactions.Count - 1
+                                tips += CDbl(APIData.rows(RowCount).transactions(TranCount).tip)
                             Next
                             Dim serviceCharge As Double = 0.0
                             For ServCount As Integer = 0 To APIData.rows(RowCount).surcounts.Count - 1
-                                serviceCharge = CDbl(APIData.rows(RowCount).surcounts(ServCount).value)
+                                serviceCharge += CDbl(APIData.rows(RowCount).surcounts(ServCount).value)
                             Next
                             If GetGrossProfit Then
                                 outSales(idx) += (TotalBeforeSurcounts + serviceCharge + tax - tips) / 100.0
@@ -554,7 +558,7 @@ Public Class clDoshii_API
         Next
 
         For RowIndex As Integer = 0 To table.Rows.Count - 1
-            If sql <> "" Then sql += ""
+            If sql <> "" Then sql += vbCrLf
 
             Dim sqlvalues As String = ""
             For i As Integer = 0 To table.Columns.Count - 1
