@@ -191,6 +191,7 @@ Namespace WelroDex.SportalRestAPI
                 ActualBlob = oBlobStore.GetBlobValue()
                 Return oBlobStore
             Catch ex As Exception
+                sOutError = ex.Message
                 Return Nothing
             End Try
 
@@ -231,11 +232,12 @@ Namespace WelroDex.SportalRestAPI
                     sOutError = CStr(response)
                 End If
             Catch ex As Exception
-
+                sOutError = ex.Message
+                Return False
             End Try
 
-            ' Returns True whatever happens; a String response is copied into sOutError, and
-            ' exceptions are swallowed with sOutError left empty.
+            ' Returns True unless the call throws; a String response is copied into sOutError, and
+            ' an exception returns False with its message in sOutError.
             Return True
         End Function
         Public Function DeleteBlob(ByVal Sitecode As String, ByVal HowToReference As cBlobStore.eBlobKeyType, ByVal GUID_or_UserRef As String, ByRef sOutError As String) As Boolean
@@ -249,11 +251,12 @@ Namespace WelroDex.SportalRestAPI
             Dim oCMd As New restCommand(restCMDType.BlobStorage, sJSON)
             Try
                 Dim sRes As Object = RequestHelper.ExecuteRestCommand(oCMd, "", "", 120)
+                bRetVal = True
                 If Debugger.IsAttached Then
                     Debugger.Break()
                 End If
             Catch ex As Exception
-
+                sOutError = ex.Message
             End Try
             Return bRetVal
         End Function
