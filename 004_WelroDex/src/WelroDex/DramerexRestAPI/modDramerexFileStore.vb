@@ -81,8 +81,8 @@ Public Module modDramerexFileStore
             Me.VirtualStoragePath = oUtils.RemoveInvalidPathNameChars(VirtualPathForStorage, "")
         End Sub
         Public Function MD5Value(ByVal Filename As String) As String
-            Dim md5Hasher As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
-            Dim FS As IO.FileStream = IO.File.OpenRead(Filename)
+            Using md5Hasher As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
+            Using FS As IO.FileStream = IO.File.OpenRead(Filename)
             Dim MD5ValueStr As String = ""
 
             'Compute Hash For Each FileStream Opened
@@ -99,6 +99,8 @@ Public Module modDramerexFileStore
 
             FS.Close()
             Return MD5ValueStr.ToLower
+            End Using
+            End Using
         End Function
         Public Sub AddFile(ByVal Filename As String)
             Dim sFilenameOnly As String = My.Computer.FileSystem.GetName(Filename)
