@@ -175,7 +175,8 @@ Module rest_modExternlSqlAccess
                 iRetValue = cmd.ExecuteScalar()
 
             Catch ex As Exception
-
+                cnn.ConnectionClose()
+                Throw
             End Try
 
             cnn.ConnectionClose()
@@ -221,11 +222,11 @@ Module rest_modExternlSqlAccess
                     If Debugger.IsAttached Then
                         Debugger.Break()
                     End If
-                    Return Nothing
+                    Throw
                 End Try
 
             Catch ex As Exception
-
+                Throw
             Finally
                 cnn.ConnectionClose()
 
