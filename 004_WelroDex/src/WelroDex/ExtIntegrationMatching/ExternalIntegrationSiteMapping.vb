@@ -199,7 +199,7 @@ Namespace WelroDex.ExtIntegrationMatching
 
                     DR(Me.col_Name_ENABLED) = sitemap.Enabled
                     DR(Me.col_Name_SITECODE) = sitemap.SiteCode
-                    DR(Me.col_Name_SITENAME) = sitemap.SiteName.Replace("&amp;", "&").Replace("&quot;", "&")
+                    DR(Me.col_Name_SITENAME) = sitemap.SiteName.Replace("&amp;", "&").Replace("&quot;", """")
 
                     DR(Me.col_Name_SSCOMPANY) = BridaToSync.RosterSync2.JoinWithSeparator(sitemap.CompanyIDs)
                     DR(Me.col_Name_SSPASSWORD) = sitemap.Password
