@@ -301,7 +301,7 @@ Public Class ExternalIntegrationStaffListsMatching
                                         If Not .TerminationDate.Set Then
                                             ' Staff are listed for this site when their site list
                                             ' names it or its first entry is "ALL".
-                                            If .Sites.Contains(SiteList(Site).SiteCode) OrElse .Sites(0) = "ALL" Then
+                                            If .Sites.Contains(SiteList(Site).SiteCode) OrElse (.Sites.Count > 0 AndAlso .Sites(0) = "ALL") Then
 
                                                 Dim wcode As String = .Code
 
@@ -371,7 +371,7 @@ Public Class ExternalIntegrationStaffListsMatching
                     End If
                     SSStaff = LoadedSSStaff(.SiteCode)
 
-                    If SSStaff IsNot Nothing Then
+                    If SSStaff IsNot Nothing AndAlso SSStaff.success AndAlso SSStaff.operators IsNot Nothing Then
 
                             SSStaff.operators.Sort(Function (a, b) String.Concat(a.firstname.ToString, a.lastname.ToString).CompareTo(String.Concat(b.firstname.ToString, b.lastname.ToString)))
                             With SSStaffGrid
