@@ -19,7 +19,7 @@ Public Class GenericXmlSerializer
         Try
             Dim ms As IO.MemoryStream = New IO.MemoryStream
             Dim xs As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(T))
-            Dim xtw As New Xml.XmlTextWriter(ms, System.Text.Encoding.UTF8)
+            Dim xtw As New Xml.XmlTextWriter(ms, New System.Text.UTF8Encoding(False))
             xs.Serialize(xtw, obj)
             ' BaseStream is the same MemoryStream the writer was created on, now holding the
             ' written bytes.
