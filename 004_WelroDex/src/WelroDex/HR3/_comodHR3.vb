@@ -16,6 +16,7 @@ Module _comodHR3
 
     Public Function SetAccessToken(OrgName As String, AccessToken As String) As String
 
+        If OrgName <> WebRequestHR3Org Then WebRequestHR3Token = ""
         WebRequestHR3Org = OrgName
         ' Always returns an empty string.
         SetAccessToken = ""
@@ -211,15 +212,15 @@ Module _comodHR3
 
         Dim strHeaders As String
         strHeaders = "X-USERNAME:" & strUsername & ",X-ACCESS:" & strAccess
-        ExecuteWebRequest(True, Mappings, UseIP, IPAddress, "login", "GET", strHeaders, outinfo, False, Nothing, OutError)
+        Dim blnLoginOK As Boolean = ExecuteWebRequest(True, Mappings, UseIP, IPAddress, "login", "GET", strHeaders, outinfo, False, Nothing, OutError)
 
         ' The "=" characters are stripped from the nonce before it is hashed and echoed back in
         ' X-NONCE, so both uses see the same text.
         outinfo = outinfo.Replace("=", "")
 
-        ' ExecuteWebRequest writes OutError only on failure, so this test and the one below depend
-        ' on the caller passing OutError in empty.
-        If OutError = "" Then
+        ' ExecuteWebRequest writes OutError only on failure, so this test and the one below use
+        ' its result instead of OutError.
+        If blnLoginOK Then
 
             Dim HashGrant As String
             ' The grant is the MD5 of nonce, password and access key joined in that order, sent as
@@ -231,9 +232,9 @@ Module _comodHR3
 
             ' The second login call writes its response body straight into the module token
             ' through the ByRef argument.
-            ExecuteWebRequest(True, Mappings, UseIP, IPAddress, "login", "GET", strLoginHeaders, WebRequestHR3Token, False, Nothing, OutError)
+            blnLoginOK = ExecuteWebRequest(True, Mappings, UseIP, IPAddress, "login", "GET", strLoginHeaders, WebRequestHR3Token, False, Nothing, OutError)
 
-            If OutError = "" Then
+            If blnLoginOK Then
                 WebRequestHR3Token = WebRequestHR3Token.Replace("=", "")
                 ' An empty token still returns True, but the timestamp is left alone and the empty
                 ' token makes the next request log in again.
@@ -401,9 +402,10 @@ Module _comodHR3
 
         Dim outInfo As String = ""
 
-        ' The request result is not checked and True is always returned, so failure shows only
-        ' through outError.
-        CreateWebRequest(Mappings, UseIP, IPAddress, "payruns", "POST", outInfo, True, PayRunData, outError)
+        ' A failed request returns False, with the message in outError.
+        If Not CreateWebRequest(Mappings, UseIP, IPAddress, "payruns", "POST", outInfo, True, PayRunData, outError) Then
+            Return False
+        End If
 
         Return True
 
