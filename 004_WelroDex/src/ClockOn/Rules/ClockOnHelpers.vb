@@ -553,9 +553,9 @@ Module ClockOnHelpers
 
                 If Date.Compare(ResultWorkedDate.Date, WeekStartDate.Date) = 0 Then
 
-                    TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(SourceForm, Username, TimesheetType.ORIGINAL, WeekStartDate, WeekStartDate.AddDays(If(IsWeekly, 6, 13)), Nothing, TS, ProduceCosts)
-
-                    Return TS
+                    If TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(SourceForm, Username, TimesheetType.ORIGINAL, WeekStartDate, WeekStartDate.AddDays(If(IsWeekly, 6, 13)), Nothing, TS, ProduceCosts) Then
+                        Return TS
+                    End If
 
                 End If
 
