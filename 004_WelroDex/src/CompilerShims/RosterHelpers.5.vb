@@ -142,7 +142,7 @@ Partial Module RosterHelpers
                 For Each Col In TableToCopy.Columns
 
                     ' Only blank cells are filled, so existing values are never overwritten.
-                    If Table.Rows(iRow)(Col.ColumnName).ToString() = "" Then
+                    If Table.Rows(iRow)(Col.ColumnName).ToString() = "" AndAlso (Not IsDBNull(Row(Col.ColumnName)) OrElse Table.Columns(Col.ColumnName).DataType Is GetType(String)) Then
                         Table.Rows(iRow)(Col.ColumnName) = Row(Col.ColumnName).ToString()
                     End If
 
