@@ -13,11 +13,7 @@ Friend Class GridPrinter2
     Private PrnColBandHeader As Boolean
     Private m_PrnText As String, m_PrnFont As Font, m_PrnColor As Color
     Private PrnAutoHeight As Boolean
-    ''' <summary>
-    ''' These counters are Shared, so constructing another GridPrinter2 resets them for every
-    ''' instance.
-    ''' </summary>
-    Private Shared m_CurrentRow As Integer, m_CurrentPage As Integer
+    Private m_CurrentRow As Integer, m_CurrentPage As Integer
     Private m_MarginLeft As Integer
     Private m_MarginRight As Integer
     Private m_MarginBottom As Integer
@@ -370,7 +366,7 @@ Friend Class GridPrinter2
                 Me.m_YPos = Me.m_YPos + m_RowsHeights.Item(m_CurrentRow)
                 ForeB.Dispose() : BackB.Dispose() : BackB2.Dispose()
                 ' Fin de página
-                If CInt(Me.m_YPos) > m_PageHeight - m_MarginTop - m_MarginBottom Then
+                If CInt(Me.m_YPos) > m_PageHeight - m_MarginBottom Then
                     m_CurrentRow = m_CurrentRow + 1
                     PenB.Dispose()
                     Return True
@@ -386,8 +382,9 @@ Friend Class GridPrinter2
         If Me.m_Col <> Me.m_Areas.Count Then
             Return True
         End If
-        ' After the last area, m_Col is set back to 0 and False ends the document.
+        ' After the last area, m_Col and the page number are set back to 0 and False ends the document.
         Me.m_Col = 0
+        m_CurrentPage = 0
         Return False
     End Function
 
