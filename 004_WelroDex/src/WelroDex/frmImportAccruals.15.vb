@@ -98,6 +98,7 @@ Partial Public Class frmImportAccruals
                 iCompanyFileIndex = myobThisSite.IndexOfCompanyFile(strSiteName)
                 If iCompanyFileIndex = -1 Then
                     ShowMessageBox(frmOwner, StringTable.StringTable.GetMessageText(5122), StringTable.StringTable.GetMessageText(248468) & strSiteName)
+                    Return False
                 Else
                     strCompanyFile = myobThisSite.CompanyFiles(iCompanyFileIndex).CompanyFile
                 End If

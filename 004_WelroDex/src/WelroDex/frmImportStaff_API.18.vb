@@ -324,6 +324,8 @@ Partial Public Class frmImportStaff_API
 				i = mb.IndexOfCompanyFile(siteName)
 				If i = -1 Then
 					MessageBox.modMessageBox.Show(parentForm, CStr(GetResourceItem(5122)), CStr(ConcatTwoStrings(GetResourceItem(248468), siteName)))
+					ResolveCompanyFile = False
+					Exit Function
 				Else
 					CompanyFilePath = mb.CompanyFiles(i).CompanyFile
 				End If
