@@ -297,6 +297,7 @@ Namespace LoginDialogs2
                         vfrmSelectSite = New frmSelectSite(vlSites)
                         SiteSelectionShown = True
                         vfrmSelectSite.ShowDialog(Me)
+                        vfrmSelectSite.Dispose()
                         If vfrmSelectSite.retCancelled Then
                             Me.Close()
                             Exit Sub

@@ -42,6 +42,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
             RaiseFormShown(Me)
 
         End If
+        newImpForm.Dispose()
 
     End Sub
 
