@@ -81,7 +81,7 @@ Partial Public Class Utils
 
     Public Sub ListviewPrint(ByVal Lv As System.Windows.Forms.ListView, ByVal ReportTitle As String)
         Dim LVPrint As New ListViewPrinting.ListViewPrinter(Lv)
-        LVPrint.Print(True, "")
+        LVPrint.Print(True, ReportTitle)
     End Sub
 
     Public Function GetUserName() As String
