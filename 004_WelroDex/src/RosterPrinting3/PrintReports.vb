@@ -311,7 +311,7 @@ Module PrintReports
 
                         Dim rdi As New clPrintData.RowDetail(20, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
                         rdi.Cells.AddText(_comodMain.StaffName(iSelStaff, True, True, lEntry.StaffCode, False, False, "", False), modPrint.enumTextAlignment.MiddleLeft)
-                        rdi.Cells.AddText(lHour & StringTable.StringTable.GetMessageText(24932) & lClocks(lIndex).Time.Minute.ToString() & lAmPm)
+                        rdi.Cells.AddText(lHour & StringTable.StringTable.GetMessageText(24932) & lClocks(lIndex).Time.Minute.ToString("00") & lAmPm)
                         rdi.Cells.AddText(If(lClocks(lIndex).IsClockIn, StringTable.StringTable.GetMessageText(246228), StringTable.StringTable.GetMessageText(246236)))
                         ' The location column prefers a manual mobile location. Inside this block
                         ' associationAreaContainsStaffCode is always True, so the fallback is
