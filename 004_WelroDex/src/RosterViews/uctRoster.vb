@@ -133,8 +133,10 @@ Partial Friend Class uctPaysNewLook
 
             Next
 
-            g.DrawLine(New Drawing.Pen(System.Drawing.Color.FromArgb(255, 232, 232, 232)), GetControlLeftOffset(Me), max, i + w, max)
-            g.DrawLine(New Drawing.Pen(System.Drawing.Color.FromArgb(255, 232, 232, 232)), Me.Left, 0, Me.Left, max)
+            Using p As New Drawing.Pen(System.Drawing.Color.FromArgb(255, 232, 232, 232))
+                g.DrawLine(p, GetControlLeftOffset(Me), max, i + w, max)
+                g.DrawLine(p, Me.Left, 0, Me.Left, max)
+            End Using
 
         End Using
     End Sub
