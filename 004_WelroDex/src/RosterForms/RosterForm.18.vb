@@ -31,10 +31,10 @@ Namespace RosterForms
             Dim nextDayV2 As New ObsaTo.Core.Roster.Day
 
             If refreshAdjacentDays Then
-                ' The end date is the roster date plus 13 days for a fortnightly timesheet, or
+                ' The end date is the roster date plus 13 days for a fortnightly roster, or
                 ' plus 6 otherwise, so 14 or 7 days inclusive. For example, a start on day 0 ends
                 ' on day 6.
-                RosterBridge.GetAdjacentRosterDays(Me, RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), previousDay, nextDay, previousDayV1, nextDayV1, previousDayV2, nextDayV2, True)
+                RosterBridge.GetAdjacentRosterDays(Me, RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), previousDay, nextDay, previousDayV1, nextDayV1, previousDayV2, nextDayV2, True)
                 RefreshBoundaryDays(ctlRosterAPIv2_0, previousDayV2, nextDayV2)
             End If
 

@@ -262,9 +262,8 @@ Partial Friend Class RosterEditor
 
         If RECORDCHANGES Then
 
-            ' This span follows FortnightlyTimesheet, not FortnightlyRoster: 14 days inclusive, or
-            ' 7.
-            RosterSerialisation.RosterBridge.GetAdjacentRosterDays(Me.ParentForm, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), Nothing, Nothing, Nothing, Nothing, firstweekros, LASTWEEKROS, True)
+            ' This span follows FortnightlyRoster: 14 days inclusive, or 7.
+            RosterSerialisation.RosterBridge.GetAdjacentRosterDays(Me.ParentForm, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, App.RosterHelpers.RosterDate, App.RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, Nothing, Nothing, Nothing, firstweekros, LASTWEEKROS, True)
 
             Call RefreshLastAndFirstDays(firstweekros, LASTWEEKROS)
 
