@@ -702,7 +702,7 @@ StartImport:
                         text = StringTables.GetMessageText(659236) & CStr(.roster.roster_type_id) & StringTables.GetMessageText(69460)
                         text &= StringTables.GetMessageText(659282)
                         text = text & StringTables.GetMessageText(126568) & If(ssOperator Is Nothing, domeOperatorId & StringTables.GetMessageText(4832), "")
-                        text = StringTables.GetMessageText(659306)
+                        text &= StringTables.GetMessageText(659306)
                         If ssOperator Is Nothing Then
                             text = text & domeOperatorId & StringTables.GetMessageText(4832)
                         Else
