@@ -48,14 +48,7 @@ Namespace SiteSync
             oGarviDexSite = _comodFiles.GarviDex.Sites(iSiteIndex)
             StartupHelpers.StartupTasks.ConnectToSite(owner, oGarviDexSite.Server & Localization.StringTable.GetMessageText(210402), _comodFiles.Paths(oGarviDexSite.Server & Localization.StringTable.GetMessageText(210402), oGarviDexSite.SiteName), oGarviDexSite.SiteName, oGarviDexSite.Password, False)
 
-            ' On a failed read only GarviDex is restored, and the function stops without returning
-            ' to the previous site.
-            If _comodSerialise.ReadGarviDexSettings(False, owner, _comodFiles.GarviDex, False, modSession.enumStatus.OK, False) = False Then
-                _comodFiles.GarviDex = _comodMain.Clone(oGarviDexSettingsOld)
-                Return False
-            End If
-
-            Dim bPayGroupsLoaded As Boolean = LoadPayGroups(owner)
+            Dim bPayGroupsLoaded As Boolean = _comodSerialise.ReadGarviDexSettings(False, owner, _comodFiles.GarviDex, False, modSession.enumStatus.OK, False) AndAlso LoadPayGroups(owner)
 
             ' These flags are read now because the restore below overwrites GarviDex and Groups
             ' with the snapshots of the previous site.
