@@ -232,6 +232,7 @@ Partial Friend Class RosterPrintForm
         Dim marginsForm As New ExportLibrary.PrintMarginsForm
         ' The margins form is modal, so it closes before the preview dialog is created.
         marginsForm.ShowDialog(Me)
+        marginsForm.Dispose()
 
         Me._previewDialog = New GoodPrintPreviewDialog
 
