@@ -206,7 +206,7 @@ Partial Friend Class StaffListForm
                             msBackup.Close()
                         End Using
 
-                        Dim aDeptsBytes As Byte() = System.Text.Encoding.ASCII.GetBytes(sDeptsJson)
+                        Dim aDeptsBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(sDeptsJson)
                         Using msDepts As New MemoryStream(aDeptsBytes, 0, aDeptsBytes.Length, False, True)
                             lclsEmail.Attachments.Add(New EmailMessage.Attachment(StringTable.StringTable.GetMessageText(16524), msDepts))
                             msDepts.Close()
