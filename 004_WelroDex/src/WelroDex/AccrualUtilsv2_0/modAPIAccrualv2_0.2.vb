@@ -148,7 +148,7 @@ Partial Public Module modAPIAccrualv2_0
                 For x = .Items.Count - 1 To 0 Step -1
                     Dim accrualName As String = .Items.Keys(x)
                     'if there is no accrual for the person:passcode, remove it as well.
-                    If AccrualList.IndexOfAccrual(accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
+                    If AccrualList.IndexOfAccrual(accrualName) = -1 AndAlso .Items(accrualName).Count = 0 Then .Items.Remove(accrualName)
                 Next
             End If
         End With
@@ -169,7 +169,7 @@ Partial Public Module modAPIAccrualv2_0
                 For intAccrual = .Items.Count - 1 To 0 Step -1
                     Dim accrualName As String = .Items.Keys(intAccrual)
                     'if there is no accrual for the person:passcode, remove it as well.
-                    If groupAccrual.IndexOfAccrual(accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
+                    If groupAccrual.IndexOfAccrual(accrualName) = -1 AndAlso .Items(accrualName).Count = 0 Then .Items.Remove(accrualName)
                 Next
             End If
         End With
@@ -190,7 +190,7 @@ Partial Public Module modAPIAccrualv2_0
                 For intAccrual = .Items.Count - 1 To 0 Step -1
                     Dim accrualName As String = .Items.Keys(intAccrual)
                     'if there is no accrual for the person:passcode, remove it as well.
-                    If PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfAccrual(groupAccrual, accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
+                    If PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfAccrual(groupAccrual, accrualName) = -1 AndAlso .Items(accrualName).Count = 0 Then .Items.Remove(accrualName)
                 Next
             End If
         End With
@@ -211,7 +211,7 @@ Partial Public Module modAPIAccrualv2_0
                 For intAccrual = .Items.Count - 1 To 0 Step -1
                     Dim accrualName As String = .Items.Keys(intAccrual)
                     'if there is no accrual for the person:passcode, remove it as well.
-                    If PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfAccrual(groupAccrual, accrualName) = -1 AndAlso .Items.Count = 0 Then .Items.Remove(accrualName)
+                    If PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfAccrual(groupAccrual, accrualName) = -1 AndAlso .Items(accrualName).Count = 0 Then .Items.Remove(accrualName)
                 Next
             End If
         End With
