@@ -98,11 +98,11 @@ Partial Public Module modAPIAccrualv2_0
                                     isFixedWeeksBasis = True
                             End Select
                             ' Weeks bases replace the minute amount with a count of days that have
-                            ' minutes in this role. That count scans every day in the row, even
-                            ' when DayIndex is set.
+                            ' minutes in this role. The count stops at DayIndex, like the minutes
+                            ' above.
                             If isWeeksBasis OrElse isFixedWeeksBasis Then
                                 Dim useDays As Integer = 0
-                                For tmp As Integer = 0 To Row.Days.Count - 1
+                                For tmp As Integer = 0 To If(DayIndex = -1, Row.Days.Count - 1, DayIndex)
                                     If Row.Days(tmp).RoleMinutes(.Name, CBool(.InOT)) > 0 Then useDays += 1
                                 Next
                                 If isWeeksBasis Then
@@ -118,8 +118,9 @@ Partial Public Module modAPIAccrualv2_0
                         AddAdjustment(acrUse, CLng(sCode), .Accrue, False, dayHours, EncodeDate, "", False, tEndDate.Date, isWeeksBasis, isFixedWeeksBasis)
                         If Not .AccrueAdd Then
                             ' Only deducting roles are totalled here, in raw minutes per accrual
-                            ' name. The total feeds the "Approx." text in the message.
-                            If tsDeptCols.ContainsKey(.Accrue) Then tsDeptCols(.Accrue) += dayOrdHours Else tsDeptCols.Add(.Accrue, dayOrdHours)
+                            ' name, or as the day or week amount for those bases. The total feeds
+                            ' the "Approx." text in the message.
+                            If tsDeptCols.ContainsKey(.Accrue) Then tsDeptCols(.Accrue) += If(isWeeksBasis OrElse isFixedWeeksBasis, dayHours, dayOrdHours) Else tsDeptCols.Add(.Accrue, If(isWeeksBasis OrElse isFixedWeeksBasis, dayHours, dayOrdHours))
                         End If
                     End With
                 Next
