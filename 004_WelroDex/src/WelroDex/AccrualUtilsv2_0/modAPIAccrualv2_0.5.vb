@@ -443,7 +443,7 @@ Partial Public Module modAPIAccrualv2_0
                 If Not empStartDate.Set Then Return 0
                 Dim _mult As Integer = If(accrual.Basis = 0, 7, 14)
                 Dim WeekGoing As DateTime = empStartDate.Value.Date
-                Dim isOddWeek As Boolean = False
+                Dim isOddWeek As Boolean = True
                 If WeekGoing <= EndOfCurrentDay Then
                     Do While WeekGoing <= EndOfCurrentDay
                         If accrual.Basis = 0 OrElse isOddWeek Then
@@ -502,7 +502,7 @@ Partial Public Module modAPIAccrualv2_0
                         RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
                     End If
                     If EndOfCurrentDay.Date >= AccrueDate.AddYears(1).Date Then
-                        Do While DateDiff(DateInterval.Day, AccrueDate.Date, EndOfCurrentDay.Date) >= 365
+                        Do While AccrueDate.AddYears(1).Date <= EndOfCurrentDay.Date
                             AccrueDate = AccrueDate.AddYears(1)
                             RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
                         Loop
