@@ -359,7 +359,7 @@ Module PrintReports
                             lStaff(lIndex).ExternalPayrollCode = lStaff(lIndex).Custom(0)
                         End If
                     Else
-                        If lStaff(lIndex).Custom(1) <> "" Then
+                        If lStaff(lIndex).Custom.Count > 1 AndAlso lStaff(lIndex).Custom(1) <> "" Then
                             lStaff(lIndex).ExternalPayrollCode = lStaff(lIndex).Custom(1)
                         End If
                     End If

@@ -167,7 +167,7 @@ Partial Public Module _comodMain
                             rowStaff.Cells.AddText(mStaff(imSt).ExternalPayrollCode)
                         End If
                     ElseIf Cloud.Session.modSession.Username = Global.StringTable.StringTable.GetMessageText(134248) Then
-                        If mStaff(imSt).Custom.Count > 0 AndAlso mStaff(imSt).Custom(1) <> "" Then
+                        If mStaff(imSt).Custom.Count > 1 AndAlso mStaff(imSt).Custom(1) <> "" Then
                             rowStaff.Cells.AddText(mStaff(imSt).Custom(1))
                         Else
                             rowStaff.Cells.AddText(mStaff(imSt).ExternalPayrollCode)

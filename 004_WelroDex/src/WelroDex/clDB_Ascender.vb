@@ -233,7 +233,7 @@ Partial Public Class clDB_Ascender
                           End If
                           ExternalPayrollCode = useSubmit.Staff(staffIndex).ExternalPayrollCode
                           If Cloud.Session.modSession.Username = StringTable.StringTable.GetMessageText(134248) Then
-                            If useSubmit.Staff(staffIndex).Custom.Count > 0 Then
+                            If useSubmit.Staff(staffIndex).Custom.Count > 1 Then
                               If useSubmit.Staff(staffIndex).Custom(1) <> "" Then
                                 ExternalPayrollCode = useSubmit.Staff(staffIndex).Custom(1)
                               End If
@@ -420,7 +420,7 @@ Partial Public Class clDB_Ascender
                   ' For the session user matching this string table entry, the staff member's
                   ' first custom field replaces the payroll code when it is not empty.
                   If Cloud.Session.modSession.Username = StringTable.StringTable.GetMessageText(134248) Then
-                    If useSubmit.Staff(staffIdx).Custom.Count > 0 Then
+                    If useSubmit.Staff(staffIdx).Custom.Count > 1 Then
                       If useSubmit.Staff(staffIdx).Custom(1) <> "" Then
                         employeeCode = useSubmit.Staff(staffIdx).Custom(1)
                       End If

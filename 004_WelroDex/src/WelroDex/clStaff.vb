@@ -529,7 +529,7 @@ Namespace WelroDex
                         sPayrollCode = Item(n).Custom(0)
                     End If
                 ElseIf _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
-                    If Item(n).Custom(1) <> "" Then
+                    If Item(n).Custom.Count > 1 AndAlso Item(n).Custom(1) <> "" Then
                         sPayrollCode = Item(n).Custom(1)
                     End If
                 End If
@@ -708,7 +708,7 @@ Namespace WelroDex
                             sCode = Item(n).Custom(0)
                         End If
                     ElseIf _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
-                        If Item(n).Custom(1) <> "" Then
+                        If Item(n).Custom.Count > 1 AndAlso Item(n).Custom(1) <> "" Then
                             sCode = Item(n).Custom(1)
                         End If
                     End If

@@ -70,7 +70,7 @@ Partial Public Class frmViewTimesheet
 								If mStaff(staffIndex).Custom(0) <> "" Then
 									staffName = mStaff(staffIndex).Custom(0) & StringTable.StringTable.GetMessageText(4832) & staffName
 								End If
-							ElseIf mStaff(staffIndex).Custom(1) <> "" Then
+							ElseIf mStaff(staffIndex).Custom.Count > 1 AndAlso mStaff(staffIndex).Custom(1) <> "" Then
 								staffName = mStaff(staffIndex).Custom(1) & StringTable.StringTable.GetMessageText(4832) & staffName
 							End If
 						End If
