@@ -128,6 +128,7 @@ Partial Public Module modSubmitted
         If ExceptRoles IsNot Nothing Then
             allRoles.AddRange(ExceptRoles)
         End If
+        Dim hasExceptRoles As Boolean = ExceptRoles IsNot Nothing
         If ExceptRoles Is Nothing Then
             ExceptRoles = New List(Of String)
         End If
@@ -142,7 +143,7 @@ Partial Public Module modSubmitted
             Next
         End If
         If row IsNot Nothing Then
-            If ExceptRoles IsNot Nothing OrElse NotInRoleOnly Then
+            If hasExceptRoles OrElse NotInRoleOnly Then
                 ' Minutes outside any role are preferred, with role minutes and role days used
                 ' only when there are none. Role minutes outside ExceptRoles are taken off the
                 ' target total.
