@@ -31,10 +31,10 @@ Partial Public Module modSubmitted
                     If d = 0 Then
                         ' The first day takes its previous-day splits from the last day of the
                         ' previous timesheet, which may be Nothing.
-                        Dim PreviousDaySplits As List(Of clSubmitted.clPaidSplit) = If(LastDayOfPreviousTimesheet Is Nothing, Nothing, LastDayOfPreviousTimesheet.PaidSplits)
+                        Dim PreviousDaySplits As List(Of clSubmitted.clPaidSplit) = If(LastDayOfPreviousTimesheet Is Nothing, Nothing, FilterCountableSplits(LastDayOfPreviousTimesheet.PaidSplits, RolesToExcludeFromExceptions))
                         ShiftListToUse(d) = GetShiftDetailsFromSplitDetails(FilterCountableSplits(useSubmit.Rows(RowIndex).Days(d).PaidSplits, RolesToExcludeFromExceptions), PreviousDaySplits, NextDay)
                     Else
-                        ShiftListToUse(d) = GetShiftDetailsFromSplitDetails(FilterCountableSplits(useSubmit.Rows(RowIndex).Days(d).PaidSplits, RolesToExcludeFromExceptions), useSubmit.Rows(RowIndex).Days(d - 1).PaidSplits, NextDay)
+                        ShiftListToUse(d) = GetShiftDetailsFromSplitDetails(FilterCountableSplits(useSubmit.Rows(RowIndex).Days(d).PaidSplits, RolesToExcludeFromExceptions), FilterCountableSplits(useSubmit.Rows(RowIndex).Days(d - 1).PaidSplits, RolesToExcludeFromExceptions), NextDay)
                     End If
                 ElseIf grpUse.Shifts24Hr Then
                     ShiftListToUse(d) = GetShiftDetailsFromSplitDetails(FilterCountableSplits(useSubmit.Rows(RowIndex).Days(d).PaidSplits, RolesToExcludeFromExceptions), Nothing, NextDay)
@@ -292,7 +292,7 @@ Partial Public Module modSubmitted
                     _roleMinutes(FoundRole).PreviousDayMinutes += Split.Span.Minutes
                 End If
             Else
-                _roleMinutes.Add(New LabelCount(Split.RoleType, Split.Span.Minutes))
+                _roleMinutes.Add(New LabelCount(Split.RoleType, Split.Span.Minutes) With {.PreviousDayMinutes = If(CameFromPreviousDay, Split.Span.Minutes, 0)})
             End If
         End Sub
 #End Region

@@ -528,7 +528,7 @@ Namespace WelroDex.AwardUtilsv2_0
                         ' Days join across midnight in both directions only in this branch.
                         If GarviDexSettingsUtilsv2_0.modAPIGarviDexSettingsv2_0.BusinessHoursSpanAtLeast24Hours(BusinessHrsStartTime, BusinessHrsEndTime) AndAlso PayGroup.Shifts24Hr Then
                             If ctr = 0 Then
-                                Dim LastDaySplitLst As Core.APIIDList(Of Core.Timesheet.Split) = If(LastDayOfPreviousTimesheet Is Nothing, Nothing, LastDayOfPreviousTimesheet)
+                                Dim LastDaySplitLst As Core.APIIDList(Of Core.Timesheet.Split) = If(LastDayOfPreviousTimesheet Is Nothing, Nothing, KillZeroLengthSplitsAndExcludedRoles(LastDayOfPreviousTimesheet, RolesToExcludeFromExceptions))
 
                                 'Only one shift
                                 ShiftListToUse(ctr) = GetShiftDetailsFromSplitDetails(BusinessHours, SplitBreakDifferential, CurDate, KillZeroLengthSplitsAndExcludedRoles(Row.Days(ctr).Shift.Splits, RolesToExcludeFromExceptions), LastDaySplitLst, NextDaySplitLst)
