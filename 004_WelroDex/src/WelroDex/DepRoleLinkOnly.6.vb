@@ -65,7 +65,7 @@ Partial Public Class DepRoleLinkOnly
         Else
             ' Single quotes are doubled so a department or role name containing an apostrophe
             ' still forms a valid DataTable.Select filter.
-            rw1 = _userTable.Select("Dept='" & Replace(Dept, "'", "''") & "' and Role='" & Replace(Role, "'", "''") & "'")
+            rw1 = _userTable.Select("Department='" & Replace(Dept, "'", "''") & "' and Allowance='" & Replace(Role, "'", "''") & "'")
             i = 0
             Do Until i >= rw1.Length
                 ' Deleted rows stay in the table's change set until changes are accepted, so
