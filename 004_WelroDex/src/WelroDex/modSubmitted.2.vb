@@ -525,9 +525,9 @@ Partial Public Module modSubmitted
         If PrevTS IsNot Nothing Then
             Dim intPrevRow As Integer = PrevTS.Rows.IndexOf(Submitted.Rows(RowIdx).StaffCode)
             If intPrevRow <> -1 Then
-                ' The earlier timesheet's days from 6 + CalcOTFromDayIndex onward are carried into
+                ' The earlier timesheet's days from 7 + CalcOTFromDayIndex onward are carried into
                 ' the window that ends before CalcOTFromDayIndex.
-                For intDay As Integer = 6 + Group.OT.CalcOTFromDayIndex To 13
+                For intDay As Integer = 7 + Group.OT.CalcOTFromDayIndex To 13
                     With PrevTS.Rows(intPrevRow).Days(intDay)
                         intRunning += .TotalMinutes(RoleNames, False)
                     End With
