@@ -508,15 +508,14 @@ Public Class clDoshii_API
                                 Next
                                 tips += CDbl(Data.rows(RowCount).items(ItemCount).unitPrice)
 
-                                For ServCount As Integer = 0 To Data.rows(RowCount).surcounts.Count - 1
-                                    serviceCharge = CDbl(Data.rows(RowCount).surcounts(ServCount).value)
-                                Next
-
                                 ' The device name comes from the first item whose last action
                                 ' names a device.
                                 If DeviceName = "" AndAlso Data.rows(RowCount).items(ItemCount).lastAction.deviceName <> "" Then
                                     DeviceName = Data.rows(RowCount).items(ItemCount).lastAction.deviceName
                                 End If
+                            Next
+                            For ServCount As Integer = 0 To Data.rows(RowCount).surcounts.Count - 1
+                                serviceCharge += CDbl(Data.rows(RowCount).surcounts(ServCount).value)
                             Next
 
                             For TranCount As Integer = 0 To Data.rows(RowCount).transactions.Count - 1
