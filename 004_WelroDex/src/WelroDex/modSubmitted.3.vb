@@ -360,7 +360,7 @@ Partial Public Module modSubmitted
                     If role.AltMappings(iMap).OrigCol = r.Col Then r.Col = role.AltMappings(iMap).NewCol
                     'changing exceptions
 
-                    For iExcepIndex = 0 To r.Excep.Count - 1
+                    For iExcepIndex = 0 To If(r.Excep Is Nothing, -1, r.Excep.Count - 1)
                         ' Exception columns are remapped with the same mapping as the rule's own
                         ' column.
                         If r.Excep(iExcepIndex).Col = role.AltMappings(iMap).OrigCol Then r.Excep(iExcepIndex).Col = role.AltMappings(iMap).NewCol

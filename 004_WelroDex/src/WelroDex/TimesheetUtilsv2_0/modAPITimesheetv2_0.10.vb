@@ -276,7 +276,7 @@ cont:
         End Function
         Private Function HasWorkedLast4WeeksException(ByVal listRules As List(Of ObsaTo.Core.Rule)) As Boolean
             For r As Integer = 0 To listRules.Count - 1
-                For rE As Integer = 0 To listRules(r).Excep.Count - 1
+                For rE As Integer = 0 To If(listRules(r).Excep Is Nothing, -1, listRules(r).Excep.Count - 1)
                     If listRules(r).Excep(rE).Type = ObsaTo.Core.ExceptType.WORKED_THIS_DAY_LAST_4_WEEKS Then Return True
                 Next
             Next
