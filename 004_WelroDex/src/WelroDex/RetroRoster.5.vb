@@ -114,7 +114,8 @@ Partial Public Class RetroRoster
         Dim footerText As String
 
         weekCount = 1
-        Call New PrintDialog().ShowDialog()
+        Dim pd As New PrintDialog
+        pd.ShowDialog()
         ' A 7-day cycle prints week 1 only; any other cycle length prints both weeks.
         If _cycleLength = 7 Then weekCount = 1 Else weekCount = 2
         wage2 = weekCount
@@ -122,6 +123,7 @@ Partial Public Class RetroRoster
         wage1 = 1
         While wage1 <= wage2
             grd = If(wage1 = 1, grdWeek1, grdWeek2)
+            grd.PrintParameters.PrintDocument.PrinterSettings = pd.PrinterSettings
             ' The last column is hidden only for the print and shown again once PrintGrid returns.
             grd.Cols(grd.Cols.Count - 1).Visible = False
             grd.PrintParameters.HeaderFont = New Font("Times New Roman", 14, FontStyle.Bold)
