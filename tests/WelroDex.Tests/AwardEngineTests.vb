@@ -77,10 +77,10 @@ Public Class AwardEngineTests
         Return ts
     End Function
 
-    ''' <summary>Payroll: the collated row of staff "1", pay minutes and dollars filled out.</summary>
-    Private Shared Function Collate(pgs As Core.PayGroups, gd As Core.GarviDexSettings, ts As Core.Timesheet) As CollatedTimesheetRow
+    ''' <summary>Payroll: the collated row of staff "1", pay minutes and dollars filled out; before holds the rows of the fortnight before.</summary>
+    Private Shared Function Collate(pgs As Core.PayGroups, gd As Core.GarviDexSettings, ts As Core.Timesheet, Optional before As modAPIAwardv2_0.EightFourTwoWeekBaseTS = Nothing) As CollatedTimesheetRow
         Dim interp As New modAPIAwardv2_0.Interpreter(ts, gd, New Core.UserSettings, pgs, New Core.CustomisedAward, New Core.PayDetails, New Core.PubHols, New Core.PubHols, False)
-        Return interp.AllocateAllPaidShiftsToPayMinutes(Nothing, "SITE", StaffList("1"), Monday, True, Nothing, Nothing, Nothing, False,
+        Return interp.AllocateAllPaidShiftsToPayMinutes(Nothing, "SITE", StaffList("1"), Monday, True, Nothing, Nothing, before, False,
                                                         Not gd.FortnightlyTimesheet, New Core.CustomisedAward, False, True, True)("1")
     End Function
 
@@ -130,6 +130,16 @@ Public Class AwardEngineTests
         Assert.Equal(2280, Mins(row, Ord))
         Assert.Equal(240, Mins(row, Ord, 4))
         Assert.Equal({120.0F, 150.0F}, {Mins(row, OT15, 4), Mins(row, OT20, 4)})
+
+        ' Counted from Thursday (CalcOTFromDayIndex 3): Monday to Wednesday count on from the last
+        ' four days of the fortnight before (1200 minutes; its day 9 is not one of them), so the
+        ' last 450 of Wednesday are overtime and Thursday starts a new count.
+        pgs.Current.Groups(0).OT.CalcOTFromDayIndex = 3
+        Dim fn As New Core.GarviDexSettings With {.FortnightlyTimesheet = True}
+        Dim before As New modAPIAwardv2_0.EightFourTwoWeekBaseTS
+        before.TwoWeekTS("1") = Collate(pgs, fn, Sheet(fn, At(9, 8, 0), At(9, 18, 0), At(11, 8, 0), At(11, 20, 0), At(13, 8, 0), At(13, 16, 0)))
+        row = Collate(pgs, gd, Sheet(gd, times.ToArray), before)
+        Assert.Equal({510.0F, 510.0F, 60.0F, 510.0F}, {Mins(row, Ord, 0), Mins(row, Ord, 1), Mins(row, Ord, 2), Mins(row, Ord, 3)})
     End Sub
 
     <Fact>

@@ -109,4 +109,19 @@ Public Class LoginSiteTests
         Assert.Equal(1, loc.rawMFATokens.Count)
     End Sub
 
+    ''' <summary>Job 2: a time-stamped copy of the location settings (name.+yyMMddHHmmss) is found as the newest one, as ReadLocationSettings' ReadTheObject resolves the name.</summary>
+    <Fact>
+    Public Sub TimeStampedLocationSettingsAreFoundAsTheNewestCopy()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath, "stamped-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Try
+            Dim name = IO.Path.Combine(dir, _comodFiles.sLocationFile)
+            IO.File.WriteAllText(name & ".+250303091500", "")
+            IO.File.WriteAllText(name & ".+250304101500", "")
+            Assert.Equal(name & ".+250304101500", Cloud.Session.modSession.GetLocalFileInstance(name, False))
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class

@@ -12,9 +12,11 @@ Public Class PrintPublishTests
     Private Shared ReadOnly Monday As New Date(2025, 3, 3)
     Private Const Cafe = "harbourcafe"
     Private ReadOnly mCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+    Private ReadOnly mAccess As clAccess = _comodFiles.Access
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Threading.Thread.CurrentThread.CurrentCulture = mCulture
+        _comodFiles.Access = mAccess
         _comodMain.BridaToAPIv2_0 = Nothing
     End Sub
 
@@ -106,7 +108,7 @@ Public Class PrintPublishTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 11: the emailed roster (clHoursRoster, as frmEmailRoster fills it) gives the member's shift as a calendar event and its times in the message.</summary>
+    ''' <summary>Job 11: the emailed roster (clHoursRoster, as frmEmailRoster fills it) gives the member's shift as a calendar event and its times in the message, and goes out for the departments chosen.</summary>
     <Fact>
     Public Sub EmailedRosterCarriesTheShiftAsACalendarEvent()
         Dim staff = Settings()
@@ -119,6 +121,17 @@ Public Class PrintPublishTests
         ' The six days without a shift go in as closed.
         Assert.Equal(7, cal.Events.Count)
         Assert.Contains(">09:00AM</td><td>05:30PM<", body)
+        ' A user restricted to Bar and Kitchen who chose Bar sends Bar only (FilterDepartmentsForUser, as frmEmailRoster calls it).
+        _comodFiles.Depts.Use = True
+        For Each d In {"Bar", "Kitchen", "Floor"}
+            _comodFiles.Depts.Add(d, "", "", 1, 0)
+        Next
+        Dim u As New clAccess.User("ann@harbour.test", "pw")
+        u.SetAPIPermissions(Cafe, New SecurityUtilsv2_0.modAPISecurityv2_0.AuthDetails.Permissions With {.Depts = New List(Of String) From {"Bar", "Kitchen"}})
+        _comodFiles.Access = New clAccess
+        _comodFiles.Access.Users.Add(u)
+        _comodFiles.Access.ForceLoggedInUserIndex(0)
+        Assert.Equal({"Bar"}, CType(Run("App.RosterHelpers", "FilterDepartmentsForUser", New List(Of String) From {"Bar"}), List(Of String)))
     End Sub
 
     ''' <summary>Job 13: the printed roster (ConvertRosterData, as the roster print helper builds it) holds the member's shift, and the roster print form draws it on one page.</summary>

@@ -117,4 +117,14 @@ Public Class StaffTests
                 End Sub)
     End Sub
 
+    ''' <summary>Job 29: the balance the staff editor's accrual dialog (frmAccrual) shows: leave taken after a set-to lowers it.</summary>
+    <Fact>
+    Public Sub LeaveTakenAfterASetToLowersTheAccrualBalance()
+        Dim accrual As New clGroups.clAccrual With {.Name = "Annual Leave", .Basis = modEnums.enmAccrualBasis.accrue_fixed_hours_per_non_overtime_hour_worked}
+        Dim adjusts As New List(Of Core.AccrualAdjustment) From {
+            New Core.AccrualAdjustment With {.IsSetTo = True, .Minutes = 600, .Effective = New Date(2025, 3, 3, 23, 59, 59)},
+            New Core.AccrualAdjustment With {.Minutes = -120, .Effective = New Date(2025, 3, 4)}}
+        Assert.Equal(8.0F, AccrualUtilsv2_0.modAPIAccrualv2_0.GetHoursAtEndOfDay(False, Date.MinValue, accrual, New clGroups.clPayGroup, New Date(2025, 3, 5), adjusts))
+    End Sub
+
 End Class
