@@ -247,11 +247,10 @@ Partial Public Class frmEndOfDay_API
                     Dim rosterStart As Date = BaseDate.AddDays(-7)
                     Dim rosterEnd As Date = rosterStart.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
                     Dim sinceStart As TimeSpan = rosterStart.Subtract(_comodFiles.SiteSettings.RotatingRosters.StartDate)
-                    ' VB evaluates this as ((Days / 14) Mod WeekCount) + 1 in floating point, so
+                    ' VB evaluates this as ((Days \ 14) Mod WeekCount) + 1 in whole numbers, so
                     ' the week is 1-based. For example, 42 days with WeekCount 2 gives 3 Mod 2 + 1
-                    ' = 2. A day count that is not a multiple leaves a fraction, which CInt rounds
-                    ' to nearest even.
-                    Dim rosterWeek As Integer = CInt(sinceStart.Days / 14 Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
+                    ' = 2. A day count that is not a multiple counts whole fortnights only.
+                    Dim rosterWeek As Integer = CInt(sinceStart.Days \ 14 Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
                     _comodSerialise.ReadRotatingRoster(Me, rosterStart, rosterWeek, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Nothing, Nothing, Nothing, _roster, Nothing, False, False, False, False, True)
                     ' The generated rotating roster is written back, so a later load finds it by
                     ' start date.
@@ -263,7 +262,7 @@ Partial Public Class frmEndOfDay_API
                     ' Same 1-based week as the fortnightly branch, but the divisor follows the
                     ' roster length. For example, weekly with 28 days and WeekCount 4 gives 4 Mod
                     ' 4 + 1 = week 1.
-                    Dim rosterWeek As Integer = CInt(sinceStart.Days / If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7) Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
+                    Dim rosterWeek As Integer = CInt(sinceStart.Days \ If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7) Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
                     _comodSerialise.ReadRotatingRoster(Me, rosterStart, rosterWeek, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Nothing, Nothing, Nothing, _roster, Nothing, False, False, False, False, True)
                     _comodSerialise.WriteRoster(Me, rosterStart, Nothing, Nothing, False, _comodFiles.StaffAPI, New ObsaTo.Core.Roster(rosterStart, rosterEnd), _roster, Nothing, True, True, False)
                 End If

@@ -218,19 +218,19 @@ Partial Public Class frmEndOfDay_API_Faster
         If _comodFiles.SiteSettings.RotatingRosters.Use AndAlso Not blnRosterFound Then
             If SkipValidation AndAlso _comodFiles.GarviDex.FortnightlyRoster Then
                 deltaT = BaseDate.AddDays(-7) - _comodFiles.SiteSettings.RotatingRosters.StartDate
-                ' VB evaluates this as ((Days / 14) Mod WeekCount) + 1, giving a 1-based position
+                ' VB evaluates this as ((Days \ 14) Mod WeekCount) + 1, giving a 1-based position
                 ' in the rotation. For example, 28 days after the start with WeekCount 3 gives 28
-                ' / 14 = 2, then 2 Mod 3 = 2, then 3.
-                intNumOfIdents = CInt(deltaT.Days / 14 Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
+                ' \ 14 = 2, then 2 Mod 3 = 2, then 3.
+                intNumOfIdents = CInt(deltaT.Days \ 14 Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
                 ' The generated rotating roster is saved under the same date it was read for.
                 _comodSerialise.ReadRotatingRoster(Me, BaseDate.AddDays(-7), intNumOfIdents, Global.App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Nothing, Nothing, Nothing, _roster, Nothing, False, False, False, False, True)
                 _comodSerialise.WriteRoster(Me, BaseDate.AddDays(-7), Nothing, Nothing, False, _comodFiles.StaffAPI, New ObsaTo.Core.Roster(), _roster, Nothing, True, True, False)
             Else
                 deltaT = BaseDate - _comodFiles.SiteSettings.RotatingRosters.StartDate
                 ' Same 1-based rotation position, stepping by 7 or 14 days. For example, a weekly
-                ' roster 21 days after the start with WeekCount 2 gives 21 / 7 = 3, then 3 Mod 2 =
+                ' roster 21 days after the start with WeekCount 2 gives 21 \ 7 = 3, then 3 Mod 2 =
                 ' 1, then 2.
-                intNumOfIdentsTS = CInt(deltaT.Days / IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7) Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
+                intNumOfIdentsTS = CInt(deltaT.Days \ If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7) Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
                 _comodSerialise.ReadRotatingRoster(Me, BaseDate, intNumOfIdentsTS, Global.App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Nothing, Nothing, Nothing, _roster, Nothing, False, False, False, False, True)
                 _comodSerialise.WriteRoster(Me, BaseDate, Nothing, Nothing, False, _comodFiles.StaffAPI, New ObsaTo.Core.Roster(), _roster, Nothing, True, True, False)
             End If

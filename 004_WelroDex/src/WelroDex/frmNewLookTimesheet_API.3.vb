@@ -79,8 +79,8 @@ Partial Public Class frmNewLookTimesheet_API
                 If isSecondWeek AndAlso LoadFortnightlyTimesheet(_comodFiles.GarviDex, Me.StartDate, Me.EndDate) Then
                     Dim rosterSpan As TimeSpan = GetDateDifference(Me.StartDate.AddDays(-7), _comodFiles.SiteSettings.RotatingRosters.StartDate)
                     ' Worked example: 28 days since the rotation start, with 3 rotation weeks,
-                    ' gives 28 / 14 = 2, 2 Mod 3 = 2, and 2 + 1 = 3, so rotation week 3 is read.
-                    Dim rotationWeek As Integer = CInt(rosterSpan.Days / 14 Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
+                    ' gives 28 \ 14 = 2, 2 Mod 3 = 2, and 2 + 1 = 3, so rotation week 3 is read.
+                    Dim rotationWeek As Integer = CInt(rosterSpan.Days \ 14 Mod _comodFiles.SiteSettings.RotatingRosters.WeekCount + 1)
                     _comodSerialise.ReadRotatingRoster(Me, Me.StartDate.AddDays(-7), rotationWeek, Global.App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Nothing, Nothing, Nothing, _roster, Nothing, False, False, False, False, True)
                     _comodSerialise.WriteRoster(Me, Me.StartDate.AddDays(-7), Nothing, Nothing, False, _comodFiles.StaffAPI, New ObsaTo.Core.Roster(), _roster, Nothing, True, True, False)
                 Else

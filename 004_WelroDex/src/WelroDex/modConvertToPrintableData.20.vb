@@ -133,10 +133,9 @@ Partial Public Module modConvertToPrintableData
                     Dim tsDaysDif As TimeSpan = If(bMarkShiftSplitPoint, dateWeekStart.AddDays(-7), dateWeekStart) - .StartDate
                     ' Days since StartDate are made positive, divided into 7- or 14-day periods,
                     ' taken Mod WeekCount, plus one, then rounded by CInt. For a weekly roster
-                    ' with WeekCount 4, 21 days gives 3 Mod 4 + 1 = week 4, and 10 days gives 1.43
-                    ' + 1, which rounds to week 2. A WeekCount of 0 yields NaN, and CInt then
-                    ' throws.
-                    Dim iRotatingWeekNumber As Integer = CInt(Math.Abs(tsDaysDif.Days) / If(GarviDex.FortnightlyRoster, 14, 7) Mod .WeekCount + 1)
+                    ' with WeekCount 4, 21 days gives 3 Mod 4 + 1 = week 4, and 10 days gives 1 + 1,
+                    ' week 2. A WeekCount of 0 throws.
+                    Dim iRotatingWeekNumber As Integer = CInt(Math.Abs(tsDaysDif.Days) \ If(GarviDex.FortnightlyRoster, 14, 7) Mod .WeekCount + 1)
 
                     rotatingInfo = "ROTATING " & IIf(GarviDex.FortnightlyRoster, "FORTNIGHTLY", "WEEKLY") & " ROSTER WEEK NUMBER " & iRotatingWeekNumber.ToString & vbNewLine
                 End If

@@ -153,10 +153,9 @@ Partial Public Module modConvertToPrintableData
             Dim lweek As TimeSpan = pStartDate - lRotation.StartDate
             ' The quotient uses / so it is a Double, and it is rounded rather than truncated when
             ' stored in the Integer. For example, a weekly roster with 4 rotation weeks and a
-            ' start 11 days after the rotation start gives 11/7 = 1.57, Mod 4 = 1.57, plus 1 =
-            ' 2.57, stored as week 3. Mod keeps the sign, so a start 7 days before the rotation
-            ' start gives week 0.
-            Dim lWeeknum As Integer = ((lweek.Days / IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)) Mod lRotation.WeekCount) + 1
+            ' start 11 days after the rotation start gives 11\7 = 1, Mod 4 = 1, plus 1 = week 2.
+            ' Mod keeps the sign, so a start 7 days before the rotation start gives week 0.
+            Dim lWeeknum As Integer = ((lweek.Days \ If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)) Mod lRotation.WeekCount) + 1
             lExtraTitle = StringTable.StringTable.GetMessageText(44902) & IIf(_comodFiles.GarviDex.FortnightlyRoster, StringTable.StringTable.GetMessageText(247068), StringTable.StringTable.GetMessageText(247056)) & StringTable.StringTable.GetMessageText(4832) & lWeeknum.ToString & StringTable.StringTable.GetMessageText(16844)
          End If
          lRotation = Nothing
