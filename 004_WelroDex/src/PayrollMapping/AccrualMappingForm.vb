@@ -127,13 +127,16 @@ Partial Friend Class AccrualMappingForm
 
         End If
 
-        ' Clearing the source and members first lets a repeat call rebind the new list. With empty
-        ' members the combo shows each pair's ToString, such as "[Format, Format]".
+        ' Clearing the source and members first lets a repeat call rebind the new list. The combo
+        ' then shows each pair's Key (the format name, as layouts store ProfileName) and
+        ' SelectedValue is the pair's format.
         Me.cmbPayrollFormat.DataSource = Nothing
         Me.cmbPayrollFormat.DisplayMember = ""
         Me.cmbPayrollFormat.ValueMember = ""
 
         Me.cmbPayrollFormat.DataSource = ProfileNames
+        Me.cmbPayrollFormat.DisplayMember = "Key"
+        Me.cmbPayrollFormat.ValueMember = "Value"
 
         ' The list always holds at least the current format, so index 0 exists.
         Me.cmbPayrollFormat.SelectedIndex = 0
