@@ -1308,7 +1308,7 @@ Namespace WelroDex
                                         PayrollItems.Item(Counter).Success = True
 
                                         Try
-                                            My.Computer.FileSystem.RenameFile(CsvAttachement, CsvAttachement.Substring(CsvAttachement.Length - 4, CsvAttachement.Length) + StringTable.StringTable.GetMessageText(139070))
+                                            My.Computer.FileSystem.RenameFile(CsvAttachement, System.IO.Path.GetFileNameWithoutExtension(CsvAttachement) + StringTable.StringTable.GetMessageText(139070))
                                         Catch ex As Exception
 
                                         End Try
