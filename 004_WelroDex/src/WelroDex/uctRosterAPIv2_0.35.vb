@@ -82,7 +82,7 @@ Partial Friend Class uctRosterAPIv2_0
                 ' adds one line, and a zero variance adds nothing.
                 For i As Integer = 0 To lBudget.Count - 1
                     If lBudget(i).Variance > 0 Then
-                        outOverBudgetMessage &= If(_comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), lBudget(i).DepartmentName & vbCrLf, lBudget(i).DepartmentName & " is " & Format(lBudget(i).Variance, "C2") & vbCrLf)
+                        outOverBudgetMessage &= If(Not _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS), lBudget(i).DepartmentName & vbCrLf, lBudget(i).DepartmentName & " is " & Format(lBudget(i).Variance, "C2") & vbCrLf)
                         bOverAll = True
                     End If
                 Next
