@@ -118,12 +118,14 @@ Partial Class RosterForm
                 If _comodSerialise.WriteRotatingRoster(Me, RosterHelpers.RosterDate, RosterHelpers.RotationWeek2, _legacyRosterOrig, _legacyRoster, True, StaffAPI, StaffRoster, _currentRoster2, _currentRoster, True, False, True) Then
                     MessageBoxCompat.ShowMessage(Me, CStr(LoadResourceString(779106)), MsgBoxStyle.OkOnly, Nothing)
                 Else
+                    Me.Cursor = Cursors.Default
                     blnResult = False
                     Return blnResult
                 End If
 
             Case enumRosterType.TEMPLATE
                 If Not _comodSerialise.WriteTemplate(Me, RosterHelpers.RosterDate, RosterHelpers.DepartmentFilter, _legacyRosterOrig, _legacyRoster, True, StaffAPI, StaffRoster, _currentRoster2, _currentRoster, True, False, True) Then
+                    Me.Cursor = Cursors.Default
                     blnResult = False
                     Return blnResult
                 End If
