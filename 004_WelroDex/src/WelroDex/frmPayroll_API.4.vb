@@ -201,14 +201,14 @@ Partial Public Class frmPayroll_API
         flgEndingDayMatches = False
 
         ' The list always holds the default ending day, so index 0 always exists.
-        strHeading = WeekdayName(LastDayIndices(0) + 1, False, FirstDayOfWeek.System)
+        strHeading = WeekdayName(LastDayIndices(0) + 1, False, FirstDayOfWeek.Monday)
 
         If Weekday(Me.dtpEndingOn.Value, FirstDayOfWeek.Monday) - 1 = LastDayIndices(0) Then
             flgEndingDayMatches = True
         End If
 
         For intDayIndex = 1 To LastDayIndices.Count - 1
-            strHeading &= IIf(intDayIndex = LastDayIndices.Count - 1, " and ", ", ") & WeekdayName(LastDayIndices(intDayIndex) + 1, False, FirstDayOfWeek.System)
+            strHeading &= IIf(intDayIndex = LastDayIndices.Count - 1, " and ", ", ") & WeekdayName(LastDayIndices(intDayIndex) + 1, False, FirstDayOfWeek.Monday)
             If Weekday(Me.dtpEndingOn.Value, FirstDayOfWeek.Monday) - 1 = LastDayIndices(intDayIndex) Then
                 flgEndingDayMatches = True
             End If
