@@ -26,7 +26,6 @@ Namespace WelroDex.AwardUtilsv2_0
                 Dim CalcCol As Integer
                 Dim DayNo As Integer
                 Dim SplitNo As Integer
-                Dim Span As Integer
                 Dim l As Integer
                 Dim base_rate As Single
                 Dim compare_rate As Single
