@@ -125,7 +125,8 @@ Namespace WelroDex.AwardUtilsv2_0
                         ' Split times are offset before the lookup against day 0's shifts, and -1
                         ' from ShiftSpanning means no shift covers them. A counted 22:00-02:00
                         ' split adds 240 minutes.
-                        If DailyShift.Days(0).ShiftSpanning(split.StartTime.AddMinutes(If(Range(0).IsVisible = True AndAlso (split.StartTime - WeekCommencingDate.AddDays(-1)).TotalMinutes > 24 * 60, 0, -24 * 60)), split.EndTime.AddMinutes(If(Range(0).IsVisible = True AndAlso (split.StartTime - WeekCommencingDate.AddDays(-1)).TotalMinutes > 24 * 60, 0, -24 * 60))) <> -1 AndAlso split.IsOT Then
+                        Dim offsetMinutes As Integer = If(Range(0).IsVisible = True AndAlso (split.StartTime - WeekCommencingDate.AddDays(-1)).TotalMinutes > 24 * 60, 0, -24 * 60)
+                        If DailyShift.Days(0).ShiftSpanning(split.StartTime.AddMinutes(offsetMinutes), split.EndTime.AddMinutes(offsetMinutes)) <> -1 AndAlso split.IsOT Then
                             HoursInOT(0) += (split.EndTime - split.StartTime).TotalMinutes
                         End If
 
