@@ -82,8 +82,9 @@ Partial Friend Class AvailabilityForm
         Do Until dteCounter.Date > dteEnd.Value.Date
             ' These keys must match the tab captions exactly, since tabs are kept or hidden by
             ' comparing their Text.
-            If Not strDays.Contains(WeekdayName(Weekday(dteCounter, FirstDayOfWeek.Monday), False, FirstDayOfWeek.Monday)) Then
-                strDays.Add(WeekdayName(Weekday(dteCounter, FirstDayOfWeek.Monday), False, FirstDayOfWeek.Monday))
+            Dim dayName As String = WeekdayName(Weekday(dteCounter, FirstDayOfWeek.Monday), False, FirstDayOfWeek.Monday)
+            If Not strDays.Contains(dayName) Then
+                strDays.Add(dayName)
             End If
             dteCounter = dteCounter.AddDays(1)
         Loop
