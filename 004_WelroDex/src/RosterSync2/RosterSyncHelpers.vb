@@ -572,7 +572,7 @@ StartImport:
                             messages.Add(text)
                         End If
                         roster.Days(dayDate).Shifts.RemoveAt(shiftIndex)
-                    ElseIf staffCode <> "" Then
+                    Else
                         roster.Days(dayDate).Shifts.RemoveAt(shiftIndex)
                     End If
                 Next
