@@ -195,7 +195,7 @@ Public Module _comodIPayroll
             _comodMain.gfrmDebugAPI.Show()
         End If
 
-        PromptForLogin(Form)
+        If Not PromptForLogin(Form) Then Return False
 
         ' AccessTokenExpiry records when the token was obtained. CreateWebRequest signs in again
         ' four minutes after this time.
@@ -497,8 +497,8 @@ Public Module _comodIPayroll
         ' result, and the time part must match too. If the status, upper-cased, matches the table
         ' text, the function returns False with a message. Any other status returns True. If
         ' nothing matches, the period counts as open.
-        For SearchCount = 0 To CurrentInfo.content.Count - 1
-            MatchingPayroll = CurrentInfo.content(SearchCount)
+        For SearchCount = 0 To PayrollInfo.Count - 1
+            MatchingPayroll = PayrollInfo(SearchCount)
             If MatchingPayroll.payFrequencies IsNot Nothing Then
                 For transCount = 0 To MatchingPayroll.payFrequencies.Count - 1
                     If MatchingPayroll.payFrequencies(transCount).included Then
