@@ -38,7 +38,7 @@ Public Class IniFileMod
         strret = GetPrivateProfileString(Appname1, KeyName1, "", Buf, Nsize, Ini_FileName1)
         If strret <> 0 Then
             ' Only the text before the first tab is kept.
-            ReadIni = StrField(Trim(Buf), vbTab, 1)
+            ReadIni = StrField(Trim(Microsoft.VisualBasic.Left(Buf, CInt(strret))), vbTab, 1)
         Else
             ReadIni = ""
         End If
