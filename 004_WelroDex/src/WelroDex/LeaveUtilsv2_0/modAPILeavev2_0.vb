@@ -250,6 +250,9 @@ Module modAPILeavev2_0
         Parm.API = BridaToAPIv2_0
 
         Result = DoProcess(Nothing, AddressOf ProcessRead, Parm, "", "", False, True, False)
+        If Result Is Nothing Then
+            Return False
+        End If
         If Result.Success Then
             outOrigLeave = Result.OrigLeave
             outLeaveToChange = Result.LeaveToChange
@@ -272,6 +275,9 @@ Module modAPILeavev2_0
         Parm.EndDate = EndDate
 
         Result = DoProcess(Nothing, AddressOf ProcessReadStaffLeave, Parm, "", "", False, True, False)
+        If Result Is Nothing Then
+            Return False
+        End If
         If Result.Success Then
             outLeaveToChange = Result.StaffLeave
             Return True
