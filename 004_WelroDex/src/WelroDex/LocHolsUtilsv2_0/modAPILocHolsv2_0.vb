@@ -51,9 +51,7 @@ Public Module modAPILocHolsv2_0
         cWriteValues.OrigLocHols = OrigLocHols
         cWriteValues.ChangedLocHols = ChangedLocHols
         cWriteValues.Api = _comodMain.BridaToAPIv2_0
-        If RefreshLocalCopies Then
-            cWriteValues.RefreshStatus = New Core.LocalCopyRefresh(True)
-        End If
+        cWriteValues.RefreshStatus = New Core.LocalCopyRefresh(RefreshLocalCopies)
 
         Dim UpdateInfo As WriteState = _comodLockForm.DoProcess(Form, AddressOf UpdateLocHolsProcess, cWriteValues, "", "", False, ReEnableControlsOnSuccess, False)
         If UpdateInfo Is Nothing Then
@@ -103,6 +101,7 @@ Public Module modAPILocHolsv2_0
         ' update, even if some items failed, and False as a failure reported through ErrorMessage.
         Result.HasFailures = Values.Api.UpdateLocHols(_comodMain.GetAuditDescription(), Values.SiteName, Values.OrigLocHols, Values.ChangedLocHols, Values.RefreshStatus, Result.FailedItems, Result.ErrorMessage)
         If Values.RefreshStatus.DoRefresh Then
+            Result.RefreshStatus = New Core.LocalCopyRefresh(True)
             Result.OrigLocHols = Values.OrigLocHols
             Result.ChangedLocHols = Values.ChangedLocHols
             Result.RefreshStatus.RefreshFailed = Values.RefreshStatus.RefreshFailed
@@ -117,7 +116,7 @@ Public Module modAPILocHolsv2_0
         Public ChangedLocHols As Core.PubHols
         Public RefreshStatus As Core.LocalCopyRefresh
         Public ErrorMessage As String
-        Public FailedItems As List(Of String)
+        Public FailedItems As New List(Of String)
         Public HasFailures As Boolean
         Public Api As Core
     End Class
@@ -159,23 +158,24 @@ Public Module modAPILocHolsv2_0
         If UpdateInfo Is Nothing Then
             Return False
         ElseIf UpdateInfo.HasFailures Then
+            Dim RefreshError As String = ""
             If UpdateInfo.RefreshStatus.RefreshFailed Then
                 ' Only one re-read is tried here. If it fails, message 6820 goes in front of its
                 ' error, and the result stays True because the save itself completed.
-                If Not Read(WL, SiteName, OrigLocHols, ChangedLocHols, outError) Then
-                    outError = Global.StringTable.StringTable.GetMessageText(6820) & outError
+                If Not Read(WL, SiteName, OrigLocHols, ChangedLocHols, RefreshError) Then
+                    RefreshError = Global.StringTable.StringTable.GetMessageText(6820) & RefreshError
+                    outError = RefreshError
                 End If
-                Return True
+            Else
+                OrigLocHols = UpdateInfo.OrigLocHols
+                ChangedLocHols = UpdateInfo.ChangedLocHols
             End If
-
-            OrigLocHols = UpdateInfo.OrigLocHols
-            ChangedLocHols = UpdateInfo.ChangedLocHols
             If UpdateInfo.FailedItems.Count > 0 Then
                 Dim FailedList As String = ""
                 For i As Integer = 0 To UpdateInfo.FailedItems.Count - 1
                     FailedList = FailedList & If(FailedList = "", "", Global.StringTable.StringTable.GetMessageText(4824)) & UpdateInfo.FailedItems(i)
                 Next
-                outError = FailedList
+                outError = RefreshError & If(RefreshError = "", "", Environment.NewLine) & FailedList
             End If
             Return True
         End If
