@@ -459,6 +459,7 @@ Public Class clLorvoNoConfig
         Me.BridaToLeaveRoles = New List(Of String)
         Dim ss_error As SSError = Nothing
         rostertypesList = APIa.getRosterTypesList(DomeCredentials.CompanyId, ss_error, False)
+        Dim GotRosterTypes As Boolean = rostertypesList IsNot Nothing AndAlso rostertypesList.roster_types IsNot Nothing
         Dim rm As New clSimpleSalonRosterRoleMappings
         Dim rm_item As clSimpleSalonRosterRoleMappings.RoleMap
 
@@ -477,7 +478,7 @@ Public Class clLorvoNoConfig
         End If
         JSONUtils.JSON_Serialise(RosterRoleMappings)
 
-        For i As Integer = 0 To rostertypesList.roster_types.Count - 1
+        For i As Integer = 0 To If(GotRosterTypes, rostertypesList.roster_types.Count, 0) - 1
             Dim rt = rostertypesList.roster_types(i)
             rm_item = New clSimpleSalonRosterRoleMappings.RoleMap
             rm_item.DoNotApplyInBridaTo = False
@@ -571,6 +572,7 @@ Public Class clLorvoNoConfig
             Next
         Next
 
+        If Not GotRosterTypes Then Exit Sub
         'remove the roles which are no longer in SS
         For mapping_item_count As Integer = RosterRoleMappings.Items.Count - 1 To 0 Step -1
             ' Walking from the end keeps the remaining indices valid after Remove.
@@ -712,7 +714,7 @@ Public Class clLorvoNoConfig
                         ' company it holds. Later sites under the same key add only the entry for
                         ' their own SiteCompanyID, and only if that key is not there yet.
                         OperatorLists.Add(SiteKey, sslist)
-                    ElseIf Not OperatorLists.Item(SiteKey).ContainsKey(l_Site.SiteCompanyID) Then
+                    ElseIf sslist.ContainsKey(l_Site.SiteCompanyID) AndAlso Not OperatorLists.Item(SiteKey).ContainsKey(l_Site.SiteCompanyID) Then
                         OperatorLists.Item(SiteKey).Add(l_Site.SiteCompanyID, sslist.Item(l_Site.SiteCompanyID))
                     End If
                     Exit Do
@@ -720,7 +722,7 @@ Public Class clLorvoNoConfig
 
                 attempts = attempts + 1
                 If attempts >= 5 Then
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                     Exit Do
                 End If
             Loop
@@ -991,15 +993,15 @@ Public Class clLorvoNoConfig
             operatorList = Nothing
             Company_ID = SitemappingX.SiteCompanyID
 
-            ' Finding a staff list under this key is taken to mean an operator list exists under
-            ' the same key. SortedList.Item throws KeyNotFoundException when it does not.
+            ' A site gets rows only when both a staff list and an operator list exist under the
+            ' same key.
             If isCentralSite Then
-                If Me.BridaToStaffLists.ContainsKey(SitemappingX.Sitecode) Then
+                If Me.BridaToStaffLists.ContainsKey(SitemappingX.Sitecode) AndAlso Me.SSOperatorLists.ContainsKey(SitemappingX.Sitecode) Then
                     operatorList = Me.SSOperatorLists.Item(SitemappingX.Sitecode)
                     Company_ID = SitemappingX.SiteCompanyID
                 End If
             Else
-                If Me.BridaToStaffLists.ContainsKey(SitemappingX.CentralSiteCode) Then
+                If Me.BridaToStaffLists.ContainsKey(SitemappingX.CentralSiteCode) AndAlso Me.SSOperatorLists.ContainsKey(SitemappingX.CentralSiteCode) Then
                     'get the operator lists for this child sites central site
                     operatorList = Me.SSOperatorLists.Item(SitemappingX.CentralSiteCode)
                 End If
