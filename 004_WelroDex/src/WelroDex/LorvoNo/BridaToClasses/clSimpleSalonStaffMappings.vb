@@ -322,7 +322,6 @@ Partial Public Class clSimpleSalonStaffMappings
             End If
         Next
         Dim SiteSel As String = tb.MakeSel(SiteCodes)
-        modSportal.Run_SportalSqlCmd("DELETE FROM tbl_Site WHERE Sitecode IN " & SiteSel)
 
         For i As Integer = 0 To Items.Count - 1
             ' The loop removes every occurrence, so an ID loaded twice is not deleted by mistake.
