@@ -46,6 +46,7 @@ Public Class AuthTokenRequest
 
 
         JSONData = clSimpleSalonAPI.CallSimpleSalonAuthEndPoint(apiClient, StringResources.StringTable.ResourceString01, "", requestJSON, True)
+        apiClient.Dispose()
 
 
         Try
@@ -98,6 +99,7 @@ Public Class AuthTokenRequest
         apiClient.Headers.Add(HttpRequestHeader.UserAgent, "")
 
         jsonData = clSimpleSalonAPI.CallSimpleSalonAuthEndPoint(apiClient, logout_url, "", authToken, True)
+        apiClient.Dispose()
         Try
             Dim retJ = JSONUtils.JSON_Deserialise(jsonData, GetType(AuthTokenRes))
         Catch ex As Exception
@@ -148,7 +150,7 @@ Public Class AuthTokenRequest
 
 
                 For Each b As Byte In hash
-                    hexString += String.Format("{0}", b)
+                    hexString += String.Format("{0:x2}", b)
                 Next
 
                 resString = hexString.ToLower
