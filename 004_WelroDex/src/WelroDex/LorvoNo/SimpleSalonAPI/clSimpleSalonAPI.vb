@@ -32,7 +32,7 @@ Namespace WelroDex.LorvoNo.SimpleSalonAPI
         ''' "5,7".
         ''' </summary>
         Public Function getOperators(ByVal forCompanyId As String,
-                                     ByVal ErrorInfo As ssClasses.SSError,
+                                     ByRef ErrorInfo As ssClasses.SSError,
                                      Optional ByVal TestOnly As Boolean = False) As SortedList(Of String, ssClasses.SSoperators)
             Dim cuid As String = ""
             ' Ids are split on commas with no trimming, so "5, 7" sends " 7" as the second id.
@@ -75,8 +75,9 @@ RetryToken:
 
                         End If
                         ' Clearing the token forces Login to authenticate from the stored
-                        ' credentials. This path has no retry counter of its own.
-                        If resp.Contains("token is invalid") Then
+                        ' credentials. This path shares the retry counter with the 401 path.
+                        If resp.Contains("token is invalid") AndAlso cycle < 5 Then
+                            cycle += 1
                             Me.AuthToken = Nothing
                             GoTo RetryToken
 
@@ -131,7 +132,7 @@ RetryLogin:
 
         End Function
         Public Function getRosterTypesList(ByVal ForCompanyID As String,
-                        ByVal ErrorInfo As ssClasses.SSError, ByVal TestOnly As Boolean) As ssClasses.RosterTypesList
+                        ByRef ErrorInfo As ssClasses.SSError, ByVal TestOnly As Boolean) As ssClasses.RosterTypesList
 
             Dim xType As String = "{""companyId"":""||#||""}"
             ' Only the first company id of a comma-delimited list is queried.
@@ -164,7 +165,8 @@ RetryToken:
                         cycle += 1
                         If cycle < 5 Then GoTo RetryToken
                     End If
-                    If resp.Contains("token is invalid") Then
+                    If resp.Contains("token is invalid") AndAlso cycle < 5 Then
+                        cycle += 1
                         Me.AuthToken = Nothing
                         GoTo RetryToken
                     End If
@@ -181,6 +183,7 @@ RetryToken:
                 Dim xError As New ssClasses.SSError With {.error = New ssClasses.SSError.cError, .success = False}
                 xError.error.code = "JSON_SERIALISER_FAIL"
                 xError.error.message = ex.ToString
+                ErrorInfo = xError
                 Me.Logout()
             End Try
             Me.Logout()
@@ -242,7 +245,8 @@ RetryToken:
                             cycle += 1
                             If cycle < 5 Then GoTo RetryToken
                         End If
-                        If resp.Contains("token is invalid") Then
+                        If resp.Contains("token is invalid") AndAlso cycle < 5 Then
+                            cycle += 1
                             Me.AuthToken = Nothing
                             GoTo RetryToken
                         End If
@@ -321,7 +325,7 @@ RetryToken:
             Dim response As String = WC.UploadString(New Uri(URI), GETORPOST, JSON)
             If response.Contains("Unauthorized") Then
                 ' Pauses an attached debugger. The response is returned unchanged either way.
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
             End If
             Return response
         End Function
