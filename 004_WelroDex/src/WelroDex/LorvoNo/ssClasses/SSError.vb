@@ -57,7 +57,7 @@ Namespace WelroDex.LorvoNo.ssClasses
         ''' NullReferenceException.
         ''' </summary>
         Public Function NiceMessage() As String
-            Return [error].code & "(" & [error].message
+            Return [error].code & " (" & [error].message & ")"
         End Function
 
         Public Class cError
