@@ -31,10 +31,10 @@ Namespace WelroDex.MYOB
 
     Public Class _BuyingPaymentDetails
         ''' <summary>
-        ''' These bank fields are Integers, so they always hold a number and read 0 when unset.
+        ''' These bank fields are untyped, so they keep the value as supplied and stay Nothing when unset.
         ''' </summary>
-        Public BSBNumber As Integer
-        Public BankAccountNumber As Integer
+        Public BSBNumber As Object
+        Public BankAccountNumber As Object
         Public BankAccountName As Object
         Public StatementText As Object
         Public StatementCode As Object
@@ -44,7 +44,7 @@ Namespace WelroDex.MYOB
 
     Public Class _Refund
         Public PaymentMethod As Object
-        Public CardNumber As Integer
+        Public CardNumber As Object
         Public NameOnCard As Object
         Public Notes As Object
     End Class
