@@ -24,7 +24,7 @@ Namespace WelroDex.MYOB
             ''' either still gives a string.
             ''' </summary>
             Public Overrides Function ToString() As String
-                Return Name & " " & ProductVersion & ")"
+                Return Name & " (" & ProductVersion & ")"
             End Function
         End Class
 
