@@ -76,13 +76,15 @@ Partial Public Module modMYOBAPI
             .Lines = New List(Of _Bill)
             lPurchase = New _Bill()
             With lPurchase
-                ' Only the first bill line's amount is applied, so Lines needs at least one entry.
-                ' Total wins over TotalForeign; if both are Nothing, AmountApplied is left unset.
-                If ServiceBill.Lines(0).Total IsNot Nothing Then
-                    .AmountApplied = ServiceBill.Lines(0).Total
-                ElseIf ServiceBill.Lines(0).TotalForeign IsNot Nothing Then
-                    .AmountApplied = ServiceBill.Lines(0).TotalForeign
-                End If
+                ' The amounts of all bill lines are added together. For each line, Total wins over
+                ' TotalForeign; a line with neither adds nothing.
+                For lIndex As Integer = 0 To ServiceBill.Lines.Count - 1
+                    If ServiceBill.Lines(lIndex).Total IsNot Nothing Then
+                        .AmountApplied += ServiceBill.Lines(lIndex).Total
+                    ElseIf ServiceBill.Lines(lIndex).TotalForeign IsNot Nothing Then
+                        .AmountApplied += ServiceBill.Lines(lIndex).TotalForeign
+                    End If
+                Next
                 .Type = "Service"
                 .Purchase = New _Key_Number(New Guid(lURI))
             End With
