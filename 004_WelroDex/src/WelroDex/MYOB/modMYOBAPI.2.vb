@@ -79,6 +79,7 @@ Namespace WelroDex.MYOB
                     ElseIf sResponseText.ToLower.Contains(Resources2.StringTable.GetMessageText(261902)) Then
                         ' The retry happens after about 3.1 s. DoEvents keeps the window painting
                         ' while the owner form stays disabled. This branch has no retry limit.
+                        sResponseText = String.Empty
                         RequestTimer = New Stopwatch
                         RequestTimer.Start()
                         While RequestTimer.ElapsedMilliseconds < 3100
@@ -293,6 +294,7 @@ Namespace WelroDex.MYOB
                         End If
 
                     ElseIf sResponseText.ToLower.Contains(Resources2.StringTable.GetMessageText(261902)) Then
+                        sResponseText = String.Empty
                         RequestTimer = New Stopwatch
                         RequestTimer.Start()
                         While RequestTimer.ElapsedMilliseconds < 3100
@@ -447,12 +449,13 @@ Namespace WelroDex.MYOB
             oTimer = New Stopwatch
             oTimer.Start()
             Try
-                Dim oWebResponse As HttpWebResponse = CType(oRequest.GetResponse(), HttpWebResponse)
+                Using oWebResponse As HttpWebResponse = CType(oRequest.GetResponse(), HttpWebResponse)
                 sr = New IO.StreamReader(oWebResponse.GetResponseStream())
                 sResponseTextThisTime = sr.ReadToEnd()
                 sResponseData = sResponseTextThisTime
                 sr.Close()
                 oWebResponse.Close()
+                End Using
                 oTimer.Stop()
 
                 ' The timing is logged only while the debug window is open. Its Tag holds the full
