@@ -147,10 +147,12 @@ Namespace WelroDex.MYOB
                 res1 = DirectCast(req1.GetResponse, HttpWebResponse)
 
                 reader = New StreamReader(res1.GetResponseStream())
-                ResponseText = reader.ReadToEnd
-                reader.Close()
-
-                res1.Close()
+                Try
+                    ResponseText = reader.ReadToEnd
+                Finally
+                    reader.Close()
+                    res1.Close()
+                End Try
 
                 If ResponseText = "" Then
                     Try
@@ -228,7 +230,7 @@ Namespace WelroDex.MYOB
 
                 If gfrmDebugAPI IsNot Nothing Then
                     If gfrmDebugAPI.IsDisposed = False Then
-                        DebugiTem = gfrmDebugAPI.lvwMain.Items.Add(CStr(TimerStopper.ElapsedMilliseconds))
+                        DebugiTem = gfrmDebugAPI.lvwMain.Items.Add(CStr(If(TimerStopper IsNot Nothing, TimerStopper.ElapsedMilliseconds, 0L)))
                         DebugiTem.SubItems.Add(uri)
                         DebugiTem.SubItems.Add(parameters)
                         DebugiTem.Tag = ErrorText
