@@ -79,7 +79,7 @@ Namespace WelroDex.MYOB
             ' counted. It restarts on both the cancel and submit paths.
             _apiStopwatch.Stop()
 
-            Dim xeroForm As New frmXeroAuth
+            Using xeroForm As New frmXeroAuth
             xeroForm.Text = Resources2.StringTable.GetMessageText(265254)
             ' IsWebAuthActive is only set once a code has been submitted. A second prompt
             ' therefore shows as a retry and hides the stay-authorised option.
@@ -115,6 +115,7 @@ Namespace WelroDex.MYOB
                     Exit For
                 End If
             Next
+            End Using
 
             IsWebAuthActive = True
             Return True
