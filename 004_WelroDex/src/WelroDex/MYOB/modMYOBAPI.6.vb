@@ -285,7 +285,7 @@ Namespace WelroDex.MYOB
             If Not ExecuteWithFormLock(Form,
                                        modEnums.enmPayrollFormat.MYOB_WEB_AUTH_ONCE,
                                        APIGET_SALES_SERVICEINVOICE,
-                                       "?$filter=TrackerInvoiceId ge " & FromTrackerInvoiceId & " and TrackerInvoiceId le " & ToTrackerInvoiceId & "'",
+                                       "?$filter=TrackerInvoiceId ge " & FromTrackerInvoiceId & " and TrackerInvoiceId le " & ToTrackerInvoiceId,
                                        False,
                                        returnInvoices,
                                        outError,
