@@ -77,7 +77,7 @@ Namespace WelroDex.MYOB
 
             ' This passes ReenableFormOnSuccess through, so the form is re-enabled even when no
             ' customer matches.
-            If Not FetchCustomerPages(Form, PayrollFormat, "filter=DisplayID eq '" & ODataEncode(CustomerName) & "'", outCustomers, outError, ReenableFormOnSuccess) Then
+            If Not FetchCustomerPages(Form, PayrollFormat, "$filter=DisplayID eq '" & ODataEncode(CustomerName) & "'", outCustomers, outError, ReenableFormOnSuccess) Then
                 Return False
             End If
             If outCustomers.Count > 0 Then
