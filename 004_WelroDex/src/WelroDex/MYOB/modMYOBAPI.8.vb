@@ -29,7 +29,7 @@ Namespace WelroDex.MYOB
             ' TerminatedAfter becomes an OData DateTime literal, e.g. 5 Mar 2021 14:07 gives
             ' DateTime'2021-03-05T14:07:00'. "ge" keeps employees terminated at or after that
             ' moment.
-            If ExecuteWithFormLock(Of _EmployeePayrollDetailsList)(Form, PayrollFormat, "EmployeePayrollDetails", "?orderby=LastName&$filter=terminationDate ge DateTime'" & Format(TerminatedAfter, "yyyy-MM-dd") & "T" & Format(TerminatedAfter, "HH:mm:ss") & "'", False, d, outError, False, False) Then
+            If ExecuteWithFormLock(Of _EmployeePayrollDetailsList)(Form, PayrollFormat, "EmployeePayrollDetails", "?$orderby=LastName&$filter=terminationDate ge DateTime'" & Format(TerminatedAfter, "yyyy-MM-dd") & "T" & Format(TerminatedAfter, "HH:mm:ss") & "'", False, d, outError, False, False) Then
                 outEmployeePayrollDetails.AddRange(d.Items)
                 While (d.NextPageLink IsNot Nothing)
                     ' The parameter for the next page is everything after the last "/" of
