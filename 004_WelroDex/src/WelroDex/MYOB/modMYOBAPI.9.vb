@@ -260,10 +260,13 @@ Partial Public Module modMYOBAPI
             End If
         End If
 
-        ' After trimming, the value must have at least nine characters. It is sent as three groups
-        ' of three joined by the separator text, so anything past the ninth character is dropped.
-        If TaxDetails.tfn.Trim <> "" Then
+        ' A value of at least nine characters after trimming is sent as three groups of three
+        ' joined by the separator text, so anything past the ninth character is dropped. A
+        ' shorter value is sent as trimmed.
+        If TaxDetails.tfn.Trim.Length >= 9 Then
             objPayrollDetailsItem.Tax.TaxFileNumber = TaxDetails.tfn.Trim.Substring(0, 3) & StringTable.StringTable.GetMessageText(4832) & TaxDetails.tfn.Trim.Substring(3, 3) & StringTable.StringTable.GetMessageText(4832) & TaxDetails.tfn.Trim.Substring(6, 3)
+        ElseIf TaxDetails.tfn.Trim <> "" Then
+            objPayrollDetailsItem.Tax.TaxFileNumber = TaxDetails.tfn.Trim
         End If
 
         objPayrollDetailsItem = Nothing
@@ -419,8 +422,8 @@ Partial Public Module modMYOBAPI
                                      Optional ReenableFormOnSuccess As Boolean = True) As Boolean
         Dim strResponse As String = ""
 
-        ' False is passed here whatever ReenableFormOnSuccess holds.
-        If SendWithUiLock(Of _ServiceInvoiceList.Item)(Form, PayrollFormat, StringTable.StringTable.GetMessageText(266686), ServiceInvoice, False, strResponse, outError, False, False) = False Then Return False
+        ' ReenableFormOnSuccess is passed on as given.
+        If SendWithUiLock(Of _ServiceInvoiceList.Item)(Form, PayrollFormat, StringTable.StringTable.GetMessageText(266686), ServiceInvoice, False, strResponse, outError, False, ReenableFormOnSuccess) = False Then Return False
         ' The invoice UID is the text after the last occurrence of the separator in the response.
         ' If that text is not a valid GUID, the Guid constructor throws a FormatException instead
         ' of returning False.
