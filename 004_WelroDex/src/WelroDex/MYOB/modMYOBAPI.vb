@@ -69,7 +69,7 @@ Namespace WelroDex.MYOB
                 ' The getter raises an error instead of returning Nothing, so GetCompanyFileList
                 ' must run first. The field can still be cleared through the setter.
                 If _companyFiles Is Nothing Then
-                    Err.Raise(-2147221503, "Company files has not been retrieved from MYOB yet. You need to call the function ""GetCompanyFileList"" first.")
+                    Err.Raise(-2147221503, Description:="Company files has not been retrieved from MYOB yet. You need to call the function ""GetCompanyFileList"" first.")
                 End If
                 Return _companyFiles
             End Get
@@ -161,6 +161,7 @@ Namespace WelroDex.MYOB
                 End If
             End If
 
+            CompanyUrl = ""
             ' Scans from the end, so the last entry whose name or Id matches is chosen.
             For i As Integer = _companyFiles.Count - 1 To 0 Step -1
                 If _companyFiles(i).Name = MYOBDBName OrElse _companyFiles(i).Id.ToString() = MYOBDBName Then
