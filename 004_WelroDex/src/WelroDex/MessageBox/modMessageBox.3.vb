@@ -196,7 +196,7 @@ Partial Public Module modMessageBox
             ''' <param name="icon">Message box icon to display</param>
             ''' <param name="defaultButton">Message box default button</param>
             Public Overloads Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton) As DialogResult
-                Dim dialog As New MessageBoxForm
+                Using dialog As New MessageBoxForm
                 dialog.ShowInTaskbar = False
                 dialog.Padding = New Padding(5)
 
@@ -266,6 +266,7 @@ Partial Public Module modMessageBox
                 dialog.BackColor = GetRebrandBackground()
                 dialog.ForeColor = modNewLookColours.REBRAND_FG
                 Return dialog.ShowDialog(owner)
+                End Using
             End Function
 
         End Class
