@@ -233,6 +233,7 @@ Namespace WelroDex.MessageBox
                         dialog.TopMost = True
                         result = dialog.ShowDialog()
                     End If
+                    dialog.Dispose()
                     Return result
                 End Function
 
