@@ -11,7 +11,7 @@ Namespace WelroDex.MessageBox
         ''' window is a form of this process. During capture it replaces the given owner with its
         ''' top-level control.
         ''' </summary>
-        Private Sub ResolveOwnerWindow(ByVal owner As IWin32Window)
+        Private Sub ResolveOwnerWindow(ByRef owner As IWin32Window)
 
             If owner Is Nothing Then
                 Dim curHWnd As IntPtr = IntPtr.Zero
