@@ -56,6 +56,7 @@ Public Class MyobAceDatabase
             End With
         End If
         d.OutputFolder = inoutPreviousPath
+        d.FileStarted = False
 
         Return True
     End Function
@@ -126,10 +127,13 @@ Public Class MyobAceDatabase
 
             Dim FileName As String = "Export.txt"
 
-            ' Append is False, so any existing Export.txt is replaced, and each store overwrites
-            ' the same file. With several stores only the last store's lines remain. ASCII
+            ' The first store with lines replaces any existing Export.txt; later stores in the
+            ' same export are appended to it, so every store's lines remain. ASCII
             ' encoding turns characters outside ASCII into "?".
-            My.Computer.FileSystem.WriteAllText(d.OutputFolder & "\" & FileName, d.BuildExportText(Mappings), False, System.Text.Encoding.ASCII)
+            Dim ExportText As String = d.BuildExportText(Mappings)
+            If d.FileStarted AndAlso ExportText <> "" Then ExportText = vbNewLine & ExportText
+            My.Computer.FileSystem.WriteAllText(d.OutputFolder & "\" & FileName, ExportText, d.FileStarted, System.Text.Encoding.ASCII)
+            If ExportText <> "" Then d.FileStarted = True
             Global.MessageDialogs.MessageBoxCompat.ShowMessage(parentform, "File successfully created as " & d.OutputFolder & "\" & FileName, MsgBoxStyle.OkOnly, Nothing)
 
             Result = True
@@ -274,6 +278,7 @@ Public Class MyobAceDatabase
     Private Class ExportState
         Public OutputFolder As String
         Public Groups As List(Of SiteGroup)
+        Public FileStarted As Boolean
 
         Public Sub New()
             Groups = New List(Of SiteGroup)
@@ -372,7 +377,7 @@ Public Class MyobAceDatabase
                     ' An empty LineType means a plain hours line.
                     LineType = ""
 
-                    If Entries(r).Code.Contains("|") Then
+                    If Entries(r).Code.Contains("~") Then
                         LineType = Entries(r).Code.Split("~"c)(0)
                         PayrollCodeToUse = Entries(r).Code.Split("~"c)(1)
                     End If
