@@ -110,6 +110,7 @@ Partial Public Class NewButton
             AppSettings.ControlHelpers.EnsureMontserratFont(f)
 
             Me.Font = f
+            m_Changed = False
         Else
             m_Changed = False
         End If
@@ -418,7 +419,9 @@ Partial Public Class NewButton
             ' The text starts at Padding.Left and only the horizontal left padding is applied.
             Dim clientRectangle As Rectangle = New Rectangle(buttonPadding.Left, 0, Me.Width, Me.Height)
 
-            e.Graphics.FillRectangle(New SolidBrush(backColour), 0, 0, Me.Width, Me.Height)
+            Using backBrush As New SolidBrush(backColour)
+                e.Graphics.FillRectangle(backBrush, 0, 0, Me.Width, Me.Height)
+            End Using
 
             ' On a white parent the border is drawn unless InvertBorder is set. On any other
             ' parent it is drawn only when InvertBorder is set.
@@ -430,7 +433,9 @@ Partial Public Class NewButton
                 modNewControls.DrawRoundedRectangle(Me, e.Graphics, foreColour, radius)
             End If
 
-            e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(foreColour), clientRectangle, sf)
+            Using textBrush As New SolidBrush(foreColour)
+                e.Graphics.DrawString(Me.Text, Me.Font, textBrush, clientRectangle, sf)
+            End Using
         Else
             imgWidth = Me._originalSize.Width
             imgHeight = Me._originalSize.Height
@@ -461,7 +466,9 @@ Partial Public Class NewButton
 
             drawTextArea = New Drawing.Rectangle(textX, 0, textWidth, Me.Height)
 
-            e.Graphics.FillRectangle(New SolidBrush(backColour), 0, 0, Me.Width, Me.Height)
+            Using backBrush As New SolidBrush(backColour)
+                e.Graphics.FillRectangle(backBrush, 0, 0, Me.Width, Me.Height)
+            End Using
 
             ' While pressed, a grey border is drawn whatever InvertBorder says. This only happens
             ' when the button has an icon.
@@ -492,8 +499,12 @@ Partial Public Class NewButton
                     ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, img, New Rectangle(imgX, CInt((Me.Height - imgHeight) / 2), imgWidth, imgHeight), foreColour)
             End Select
 
-            e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(foreColour), drawTextArea, sf)
+            Using textBrush As New SolidBrush(foreColour)
+                e.Graphics.DrawString(Me.Text, Me.Font, textBrush, drawTextArea, sf)
+            End Using
         End If
+
+        sf.Dispose()
     End Sub
 
     ''' <summary>
