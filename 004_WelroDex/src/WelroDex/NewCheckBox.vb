@@ -145,6 +145,7 @@ Namespace WelroDex
             Dim TextFont As System.Drawing.Font = Me.Font
             AppSettings.ControlHelpers.EnsureMontserratFont(TextFont)
             Me.Font = TextFont
+            Changing = False
         End Sub
 
         Private Sub draw_CheckBoxes(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
@@ -212,7 +213,9 @@ Namespace WelroDex
 
             FillArea = New Rectangle(TextX, 0, TextWdth + 1, Me.Height)
 
-            e.Graphics.FillRectangle(New SolidBrush(BackgroundColour), 0, 0, Me.Width, Me.Height)
+            Using BackBrush As New SolidBrush(BackgroundColour)
+                e.Graphics.FillRectangle(BackBrush, 0, 0, Me.Width, Me.Height)
+            End Using
             If mouse_down_check = True Then
                 If IsMainColour = True Then
                     modNewControls.DrawRoundedRectangle(Me, e.Graphics, Color.Gray, 16)
@@ -222,7 +225,10 @@ Namespace WelroDex
             End If
             ' The icon is centred vertically. A height of 32 with a 20 pixel box puts it at y = 6.
             ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, Check_Image, New Rectangle(IconX, CInt((Me.Height - CheckboxSize.Height) / 2), CheckboxSize.Width, CheckboxSize.Height), ForeColour)
-            e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(ForeColour), CType(FillArea, RectangleF), Format)
+            Using TextBrush As New SolidBrush(ForeColour)
+                e.Graphics.DrawString(Me.Text, Me.Font, TextBrush, CType(FillArea, RectangleF), Format)
+            End Using
+            Format.Dispose()
 
         End Sub
 
