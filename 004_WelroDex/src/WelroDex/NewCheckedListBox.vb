@@ -81,11 +81,15 @@ Public Class NewCheckedListBox
 
         ' Focus takes priority over banding.
         If (e.State And DrawItemState.Focus) <> 0 Then
-            e.Graphics.FillRectangle(New SolidBrush(modNewLookColours.SELECTED_ROW), e.Bounds)
+            Using brFill As New SolidBrush(modNewLookColours.SELECTED_ROW)
+                e.Graphics.FillRectangle(brFill, e.Bounds)
+            End Using
         ElseIf fColorBand Then
-            e.Graphics.FillRectangle(New SolidBrush(modNewLookColours.ALT_ROW), e.Bounds)
+            Using brFill As New SolidBrush(modNewLookColours.ALT_ROW)
+                e.Graphics.FillRectangle(brFill, e.Bounds)
+            End Using
         Else
-            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
         End If
 
         Dim rtTempRect As Rectangle
@@ -99,6 +103,7 @@ Public Class NewCheckedListBox
         If e.Index = Me.Items.Count - 1 Then
             e.Graphics.DrawLine(pBorder, rtTempRect.Left, rtTempRect.Bottom - 1, rtTempRect.Right, rtTempRect.Bottom - 1)
         End If
+        pBorder.Dispose()
 
         sfMain = New StringFormat
 
@@ -137,7 +142,8 @@ Public Class NewCheckedListBox
         rt = e.Bounds
         Dim rtTextRectangle As New Rectangle(New Point(iTextLeftPos, CInt(rt.Y + (rt.Height - iLineHeight) / 2)), New Size(e.Bounds.Size.Width, iLineHeight))
 
-        e.Graphics.DrawString(sText, _font, New SolidBrush(Color.Black), rtTextRectangle, sfMain)
+        e.Graphics.DrawString(sText, _font, Brushes.Black, rtTextRectangle, sfMain)
+        sfMain.Dispose()
 
     End Sub
 
