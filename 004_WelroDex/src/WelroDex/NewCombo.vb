@@ -308,13 +308,14 @@ Public Class NewCombo
         End Get
         Set(ByVal value As Integer)
             ' value is not range-checked, and getTextToDisplay indexes Items directly.
-            ' lsSelectedIndex is assigned after the Text setter has run.
+            ' lsSelectedIndex is assigned after the Text setter has run, unless a handler vetoed the
+            ' change and the text stayed as it was.
+            Dim newText As String = ""
             If value <> -1 Then
-                Text = getTextToDisplay(value)
-            Else
-                Text = ""
+                newText = getTextToDisplay(value)
             End If
-            lsSelectedIndex = value
+            Text = newText
+            If lsCheckboxes OrElse lsText = newText Then lsSelectedIndex = value
         End Set
     End Property
 
@@ -535,12 +536,12 @@ Public Class NewCombo
         Dim textSize As Size = New Utils().Textwidth(Me, measureString)
         Dim itemHeight As Integer = textSize.Height
 
-        ' Example: 20 items at a measured height of 15 px need 300 px. With Top 400 and Height 24
-        ' the list reaches 724, which is compared with the working-area height.
+        ' Example: 20 items at a measured height of 15 px need 300 px. With a screen top of 400 and
+        ' Height 24 the list reaches 724, which is compared with the bottom of the working area.
         Dim listHeight As Integer = Items.Count * itemHeight
-        Dim listBottom As Integer = Me.Top + Me.Height + listHeight
+        Dim listBottom As Integer = Me.PointToScreen(Point.Empty).Y + Me.Height + listHeight
 
-        If listBottom <= My.Computer.Screen.WorkingArea.Height Then
+        If listBottom <= Screen.FromControl(Me).WorkingArea.Bottom Then
             result = 0
         Else
             ' CInt uses banker's rounding: 7 items give 3.5, which rounds to 4, and 5 items give
@@ -684,6 +685,7 @@ Public Class NewCombo
         If showPopup Then
             ' A new popup form is constructed on every open and released after it closes. The one
             ' made in the constructor is replaced here.
+            If popupDropDown IsNot Nothing Then popupDropDown.Dispose()
             popupDropDown = Nothing
             popupDropDown = New frmNewComboPopup(Me)
 
@@ -697,6 +699,7 @@ Public Class NewCombo
                 End If
             End If
 
+            popupDropDown.Dispose()
             popupDropDown = Nothing
             Exit Sub
         End If
@@ -748,6 +751,7 @@ Public Class NewCombo
                 End If
             Next
         End Using
+        measureFont.Dispose()
     End Sub
 #End Region
 
@@ -838,11 +842,15 @@ Public Class NewCombo
         Dim textwidth As Integer = CInt(textSize.Width)
         Dim drect As New Rectangle(12, 0, textwidth + 1, Me.Height)
 
-        e.Graphics.FillRectangle(New SolidBrush(lcBackgroundColour), 0, 0, Me.Width, Me.Height)
+        Using backBrush As New SolidBrush(lcBackgroundColour)
+            e.Graphics.FillRectangle(backBrush, 0, 0, Me.Width, Me.Height)
+        End Using
 
         If parentIsWhite AndAlso Not lsForceRounded Then
             If Not lsBorderInversion Then
-                e.Graphics.DrawRectangle(New Pen(New SolidBrush(modNewLookColours.GRID_LINE)), 0, 0, Me.Width - 1, Me.Height - 1)
+                Using borderPen As New Pen(modNewLookColours.GRID_LINE)
+                    e.Graphics.DrawRectangle(borderPen, 0, 0, Me.Width - 1, Me.Height - 1)
+                End Using
             End If
         ElseIf lsBorderInversion Then
             modNewControls.DrawRoundedRectangle(Me, e.Graphics, lcText, 16)
@@ -850,17 +858,22 @@ Public Class NewCombo
 
         ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, GetArrowImage(), New Rectangle(X, CInt((Me.Height - lsImageSize.Height) / 2), lsImageSize.Width, lsImageSize.Height), lcText)
 
-        e.Graphics.DrawString(StringToDraw, lsFont, New SolidBrush(lcText), drect, StringFrmt)
+        Using textBrush As New SolidBrush(lcText)
+            e.Graphics.DrawString(StringToDraw, lsFont, textBrush, drect, StringFrmt)
+        End Using
+        StringFrmt.Dispose()
 
         ' While the menu is open, a small triangle is drawn with a 5 px pen under the arrow, its
         ' tip 5 px above the bottom edge.
         If lsMenuShowing Then
             Dim arrowCentre As Integer = CInt(X + lsImageSize.Width / 2)
 
-            e.Graphics.DrawLines(New Pen(lcText, 5.0F), New Point() {New Point(arrowCentre - 5, Me.Height), _
-                                                                     New Point(arrowCentre, Me.Height - 5), _
-                                                                     New Point(arrowCentre + 5, Me.Height), _
-                                                                     New Point(arrowCentre - 5, Me.Height)})
+            Using trianglePen As New Pen(lcText, 5.0F)
+                e.Graphics.DrawLines(trianglePen, New Point() {New Point(arrowCentre - 5, Me.Height), _
+                                                               New Point(arrowCentre, Me.Height - 5), _
+                                                               New Point(arrowCentre + 5, Me.Height), _
+                                                               New Point(arrowCentre - 5, Me.Height)})
+            End Using
         End If
     End Sub
 
@@ -928,7 +941,6 @@ Public Class NewCombo
         Dim cancel As Boolean = False
 
         If Not lsCheckboxes Then
-            lsSelectedIndex = clickedItem.Index
             Me.Text = clickedItem.Text
             Exit Sub
         End If
@@ -1052,13 +1064,18 @@ Public Class NewCombo
             textColour = modNewLookColours.ADD_BUTTON_INVERTED_TEXT
         End If
 
-        e.Graphics.FillRectangle(New SolidBrush(backColour), backRect)
+        Using backBrush As New SolidBrush(backColour)
+            e.Graphics.FillRectangle(backBrush, backRect)
+        End Using
 
         If lsCheckboxes Then
             ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, checkImage, New Rectangle(e.Bounds.X + 12, e.Bounds.Y + CInt((e.Bounds.Height - lsImageSize.Height) / 2), lsImageSize.Width, lsImageSize.Height), textColour)
         End If
 
-        e.Graphics.DrawString(itemText, New Font(lsFont.FontFamily, CSng(fontSize), FontStyle.Bold), New SolidBrush(textColour), textRect, format)
+        Using itemFont As New Font(lsFont.FontFamily, CSng(fontSize), FontStyle.Bold), itemBrush As New SolidBrush(textColour)
+            e.Graphics.DrawString(itemText, itemFont, itemBrush, textRect, format)
+        End Using
+        format.Dispose()
 
         e.DrawFocusRectangle()
     End Sub
