@@ -103,9 +103,11 @@ Public Class NewContextMenu
     Private maxwidth As Integer
 
     Private Sub MeasureItemHandle(ByVal sender As Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs)
-        ' Every item takes the width of the widest top-level label found at the last Popup, with a
-        ' fixed height of 25.
-        e.ItemWidth = maxwidth
+        ' Every item takes at least the width of the widest top-level label found at the last Popup,
+        ' widened to fit its own label, with a fixed height of 25.
+        Using measureFont As New Font(_Font.FontFamily, 10, FontStyle.Bold)
+            e.ItemWidth = Math.Max(maxwidth, CInt(e.Graphics.MeasureString(CType(sender, MenuItem).Text, measureFont).Width + 6))
+        End Using
         e.ItemHeight = 25
     End Sub
 
@@ -156,8 +158,11 @@ Public Class NewContextMenu
             txtcolor = Color.White
         End If
 
-        e.Graphics.FillRectangle(New SolidBrush(foreColor), theRect)
-        e.Graphics.DrawString(aString, New Font(_Font.FontFamily, theFont, FontStyle.Bold), New SolidBrush(txtcolor), centre, textDrawFormat)   'TEXT COLOUR
+        Using backBrush As New SolidBrush(foreColor), textFont As New Font(_Font.FontFamily, theFont, FontStyle.Bold), textBrush As New SolidBrush(txtcolor)
+            e.Graphics.FillRectangle(backBrush, theRect)
+            e.Graphics.DrawString(aString, textFont, textBrush, centre, textDrawFormat)   'TEXT COLOUR
+        End Using
+        textDrawFormat.Dispose()
         e.DrawFocusRectangle()
     End Sub
 
@@ -191,6 +196,7 @@ Public Class NewContextMenu
             Next
 
         End Using
+        cc.Dispose()
     End Sub
 
     ' The font of the header selection buttons (see ButtonListPanel), used for the menu items too.
