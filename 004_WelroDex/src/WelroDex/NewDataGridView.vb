@@ -21,28 +21,32 @@ Partial Public Class NewDataGridView
             Return
         End If
 
-        graphics.FillRectangle(New SolidBrush(MyBase.Parent.BackColor), clipBounds)
+        Using backBrush As New SolidBrush(MyBase.Parent.BackColor)
+            graphics.FillRectangle(backBrush, clipBounds)
+        End Using
 
-        ' Each ends as its visible count minus one; -1 means none are visible.
+        ' Each ends as the index of its last visible item; -1 means none are visible.
         Dim rowIdx As Integer = -1
         Dim colIdx As Integer = -1
 
         For i As Integer = 0 To Me.Rows.Count - 1
             If Me.Rows(i).Visible Then
-                rowIdx += 1
+                rowIdx = i
             End If
         Next i
 
         For col As Integer = 0 To Me.Columns.Count - 1
             If Me.Columns(col).Visible Then
-                colIdx += 1
+                colIdx = col
             End If
         Next col
 
         If rowIdx = -1 OrElse colIdx = -1 Then
             ' Width and height minus one keep the right and bottom edges inside gridBounds, since
             ' DrawRectangle covers one extra pixel.
-            graphics.DrawRectangle(New Pen(Color.FromArgb(155, 155, 155)), gridBounds.Left, gridBounds.Top, gridBounds.Width - 1, gridBounds.Height - 1)
+            Using borderPen As New Pen(Color.FromArgb(155, 155, 155))
+                graphics.DrawRectangle(borderPen, gridBounds.Left, gridBounds.Top, gridBounds.Width - 1, gridBounds.Height - 1)
+            End Using
             Return
         Else
             Dim rowBounds As Rectangle = Me.GetRowDisplayRectangle(rowIdx, True)
@@ -50,7 +54,9 @@ Partial Public Class NewDataGridView
             Dim colBounds As Rectangle = Me.GetColumnDisplayRectangle(colIdx, True)
             ' Minus one ends the line on the column's last pixel rather than one past it.
             Dim x As Integer = colBounds.Right - 1
-            graphics.DrawLine(New Pen(Color.FromArgb(155, 155, 155)), 0, y, x, y)
+            Using linePen As New Pen(Color.FromArgb(155, 155, 155))
+                graphics.DrawLine(linePen, 0, y, x, y)
+            End Using
         End If
     End Sub
 
