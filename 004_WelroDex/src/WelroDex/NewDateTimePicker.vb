@@ -222,7 +222,9 @@ Namespace WelroDex
             End If
 
             Dim bounds As Rectangle = Me.ClientRectangle
-            e.Graphics.DrawRectangle(New Pen(GRID_LINE), 0, 0, bounds.Width - 1, bounds.Height - 1)
+            Using borderPen As New Pen(GRID_LINE)
+                e.Graphics.DrawRectangle(borderPen, 0, 0, bounds.Width - 1, bounds.Height - 1)
+            End Using
         End Sub
 
         Public Overrides Property Text() As String
@@ -398,14 +400,12 @@ Namespace WelroDex
         End Sub
 
         Private Sub ValidateDateEdit()
-            If Me._AllowBlank AndAlso Me.C1TextBox1.Text = "" Then Exit Sub
+            If Me._AllowBlank AndAlso Me.C1DateEdit1.Text = "" Then Exit Sub
             Dim VarDate As Date
             If Date.TryParse(Me.C1DateEdit1.Text, VarDate) Then
                 Me.Value = VarDate
-            ElseIf Me._UseExtendedDateFormat Then
-                Me.C1DateEdit1.Text = Strings.Format(Me.Value, StringTable.StringTable.GetMessageText(131112))
             Else
-                Me.C1DateEdit1.Text = Strings.Format(Me.Value, StringTable.StringTable.GetMessageText(217818))
+                Me.NewDateTimePicker_ValueChanged(Me, New EventArgs())
             End If
         End Sub
 
