@@ -53,7 +53,9 @@ Public Class NewFlexGrid
         ' Find the width up to the last visible column
         BandWidth = If(col = -1, 0, Me.Cols(col).Right - 1)
         ' Draw the top edge.
-        e.Graphics.DrawLine(New Pen(GRID_LINE_COLUMN_HEADER), 0, 0, BandWidth, 0)
+        Using headerPen As New Pen(GRID_LINE_COLUMN_HEADER)
+            e.Graphics.DrawLine(headerPen, 0, 0, BandWidth, 0)
+        End Using
 
         ' If there is no visible row, there is nothing more to do
         If row = -1 Then
@@ -68,10 +70,12 @@ Public Class NewFlexGrid
         ' Get the last visible cell
         rect = GetCellRectDisplay(row, col)
         ' Draw the bottom and left edge.
-        e.Graphics.DrawLine(New Pen(GRID_LINE), 0, rect.Bottom - 1, rect.Right - 1, rect.Bottom - 1)
-        ' The left edge ends at the same bottom y as the bottom edge, so the two lines meet at the
-        ' corner.
-        e.Graphics.DrawLine(New Pen(GRID_LINE), 0, 0, 0, rect.Bottom - 1)
+        Using linePen As New Pen(GRID_LINE)
+            e.Graphics.DrawLine(linePen, 0, rect.Bottom - 1, rect.Right - 1, rect.Bottom - 1)
+            ' The left edge ends at the same bottom y as the bottom edge, so the two lines meet at the
+            ' corner.
+            e.Graphics.DrawLine(linePen, 0, 0, 0, rect.Bottom - 1)
+        End Using
     End Sub
 
 End Class
