@@ -86,8 +86,11 @@ Public Class NewLineButton
 
         ' The bar sits on the bottom edge. For example, with Height 46 and LineHeight 5 it covers
         ' rows 41 to 45.
-        g.FillRectangle(New SolidBrush(b), 0, Height - _LineHeight, LengthVal, _LineHeight)
-        g.DrawString(_Text, Font, New SolidBrush(defaultHoverForecolor), rect, sf)
+        Using barBrush As New SolidBrush(b), textBrush As New SolidBrush(defaultHoverForecolor)
+            g.FillRectangle(barBrush, 0, Height - _LineHeight, LengthVal, _LineHeight)
+            g.DrawString(_Text, Font, textBrush, rect, sf)
+        End Using
+        sf.Dispose()
     End Sub
     ''' <summary>
     ''' The value is also written to the base so base-class code sees the same colour.
@@ -285,6 +288,7 @@ Public Class NewLineButton
         Dim f As Font = DirectCast(Me, NewLineButton).Font
         Global.AppSettings.ControlHelpers.EnsureMontserratFont(f)
         Me.Font = f
+        s_cancelling = False
     End Sub
 End Class
 End Namespace
