@@ -47,6 +47,7 @@ Public Class NewLinkLabel
 
         AppSettings.ControlHelpers.EnsureMontserratFont(fontCopy)
         Me.Font = fontCopy
+        resizingFont = False
     End Sub
 
     Protected Overrides Sub OnMouseEnter(ByVal e As System.EventArgs)
