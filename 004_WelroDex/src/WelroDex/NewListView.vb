@@ -106,14 +106,20 @@ Namespace WelroDex
                 Dim _rect As New System.Drawing.Rectangle(rect.Left, rect.Top, rect.Width - 1, rect.Height - 1)
                 Using ss As System.Drawing.Drawing2D.GraphicsPath = GetRoundedBasePath(_rect, p_roundFLag, p_radio)
                     g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.None
-                    g.DrawPath(New System.Drawing.Pen(p_color), ss)
+                    Using borderPen As New System.Drawing.Pen(p_color)
+                        g.DrawPath(borderPen, ss)
+                    End Using
                     If p_roundFLag = RoundedBaseOptions.LEFT_SIDE_ONLY OrElse p_roundFLag = RoundedBaseOptions.BOTH_SIDES Then
                         ' Single pixels are set near the rounded bottom corners, drawn with
                         ' smoothing off.
-                        g.FillRectangle(New System.Drawing.SolidBrush(p_color), rect.Left + 2, rect.Height - 3, 1, 1)
+                        Using pixelBrush As New System.Drawing.SolidBrush(p_color)
+                            g.FillRectangle(pixelBrush, rect.Left + 2, rect.Height - 3, 1, 1)
+                        End Using
                     End If
                     If p_roundFLag = RoundedBaseOptions.RIGHT_SIDE_ONLY OrElse p_roundFLag = RoundedBaseOptions.BOTH_SIDES Then
-                        g.FillRectangle(New System.Drawing.SolidBrush(p_color), rect.Width - 3, rect.Height - 3, 1, 1)
+                        Using pixelBrush As New System.Drawing.SolidBrush(p_color)
+                            g.FillRectangle(pixelBrush, rect.Width - 3, rect.Height - 3, 1, 1)
+                        End Using
                     End If
                 End Using
             End Using
@@ -416,7 +422,9 @@ Namespace WelroDex
             Dim headerBounds As System.Drawing.Rectangle = e.Bounds
             Dim textFormat As StringFormat
 
-            e.Graphics.FillRectangle(New SolidBrush(NewLook.Colours.modNewLookColours.GRID_TITLE_BG), New Rectangle(headerBounds.Left, headerBounds.Top, rightEdge - headerBounds.Left, headerBounds.Height))
+            Using titleBrush As New SolidBrush(NewLook.Colours.modNewLookColours.GRID_TITLE_BG)
+                e.Graphics.FillRectangle(titleBrush, New Rectangle(headerBounds.Left, headerBounds.Top, rightEdge - headerBounds.Left, headerBounds.Height))
+            End Using
             e.Graphics.DrawLine(linePen, headerBounds.Left, headerBounds.Top, headerBounds.Right, headerBounds.Top)
             ' Only column 0 draws its left line, so neighbouring cells do not double the shared
             ' border.
@@ -447,16 +455,23 @@ Namespace WelroDex
             textFormat.LineAlignment = StringAlignment.Center
 
             If modRebrand.ENABLE_REBRAND Then
-                e.Graphics.DrawString(e.Header.Text, Me._FontCustom, New SolidBrush(NewLook.Colours.modNewLookColours.GRID_TITLE_FG), e.Bounds, textFormat)
+                Using textBrush As New SolidBrush(NewLook.Colours.modNewLookColours.GRID_TITLE_FG)
+                    e.Graphics.DrawString(e.Header.Text, Me._FontCustom, textBrush, e.Bounds, textFormat)
+                End Using
             Else
-                e.Graphics.DrawString(e.Header.Text, Me._FontCustom, New SolidBrush(Color.Black), e.Bounds, textFormat)
+                Using textBrush As New SolidBrush(Color.Black)
+                    e.Graphics.DrawString(e.Header.Text, Me._FontCustom, textBrush, e.Bounds, textFormat)
+                End Using
             End If
+            linePen.Dispose()
+            textFormat.Dispose()
         End Sub
 
         Private Sub DrawSubItemCell(sender As Object, e As System.Windows.Forms.DrawListViewSubItemEventArgs)
             Dim isAltRow As Boolean = e.ItemIndex Mod 2 = 1
             Dim linePen As Pen = New Pen(NewLook.Colours.modNewLookColours.GRID_LINE_COLUMN_HEADER)
             If Me._HeighlightBorderColor.HasValue Then
+                linePen.Dispose()
                 linePen = New Pen(Me._HeighlightBorderColor.Value)
             End If
 
@@ -478,23 +493,33 @@ Namespace WelroDex
             ' background. If none applies, the cell is not filled. Only the per-cell branch
             ' changes the text colour.
             If e.Item.Selected AndAlso (Me.ForcedHighlightColumn = -1 OrElse e.ColumnIndex = Me.ForcedHighlightColumn) Then
-                e.Graphics.FillRectangle(New SolidBrush(NewLook.Colours.modNewLookColours.SELECTED_ROW), New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                Using fillBrush As New SolidBrush(NewLook.Colours.modNewLookColours.SELECTED_ROW)
+                    e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                End Using
             ElseIf Me.OverrideNewLookColor Then
                 Dim cellBackColor As Color = e.Item.SubItems(e.ColumnIndex).BackColor
                 Dim cellForeColor As Color = e.Item.SubItems(e.ColumnIndex).ForeColor
-                e.Graphics.FillRectangle(New SolidBrush(cellBackColor), New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                Using fillBrush As New SolidBrush(cellBackColor)
+                    e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                End Using
                 textColor = cellForeColor
             ElseIf isAltRow Then
-                e.Graphics.FillRectangle(New SolidBrush(NewLook.Colours.modNewLookColours.ALT_ROW), New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                Using fillBrush As New SolidBrush(NewLook.Colours.modNewLookColours.ALT_ROW)
+                    e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                End Using
             ElseIf modRebrand.ENABLE_REBRAND Then
-                e.Graphics.FillRectangle(New SolidBrush(NewLook.Colours.modNewLookColours.REBRAND_BG), New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                Using fillBrush As New SolidBrush(NewLook.Colours.modNewLookColours.REBRAND_BG)
+                    e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
+                End Using
             End If
 
             ' With headers hidden, row 0 draws the top border itself. TopBorderColor overrides the
             ' border colour for that line only.
             If e.ItemIndex = 0 AndAlso Me.HideHeaders Then
                 If Me._HeighlightBorderColorTop.HasValue Then
-                    e.Graphics.DrawLine(New Pen(Me._HeighlightBorderColorTop.Value), cellBounds.Left, cellBounds.Top, cellBounds.Right, cellBounds.Top)
+                    Using topPen As New Pen(Me._HeighlightBorderColorTop.Value)
+                        e.Graphics.DrawLine(topPen, cellBounds.Left, cellBounds.Top, cellBounds.Right, cellBounds.Top)
+                    End Using
                 Else
                     e.Graphics.DrawLine(linePen, cellBounds.Left, cellBounds.Top, cellBounds.Right, cellBounds.Top)
                 End If
@@ -534,7 +559,7 @@ Namespace WelroDex
                 Dim cellText As String = e.SubItem.Text
                 ' The 1x1 placeholder means a cell with no usable suffix still leaves an empty
                 ' icon slot, so its text stays indented like its neighbours.
-                Dim img As System.Drawing.Bitmap = New Bitmap(1, 1)
+                Dim img As System.Drawing.Bitmap = Nothing
 
                 If Me.CheckBoxes AndAlso Me._UseLastCharOfSubItemAsCheckboxStatus Then
                     If e.ColumnIndex = 0 Then
@@ -573,10 +598,10 @@ Namespace WelroDex
                     Dim imageIndex As Integer = -1
                     If cellText.Length > 1 Then
                         ' The last two characters are taken as an image index: "Bob07" shows image
-                        ' 7 beside "Bob". "-1" parses but draws no image, and the suffix is still
-                        ' removed.
+                        ' 7 beside "Bob". An index outside the image list, such as "-1", draws no
+                        ' image, and the suffix is still removed.
                         If Integer.TryParse(cellText.Substring(cellText.Length - 2, 2), imageIndex) Then
-                            If imageIndex <> -1 Then
+                            If imageIndex >= 0 AndAlso imageIndex < e.Item.ImageList.Images.Count Then
                                 img = CType(e.Item.ImageList.Images(imageIndex), Bitmap)
                             End If
                             cellText = cellText.Substring(0, cellText.Length - 2)
@@ -590,6 +615,7 @@ Namespace WelroDex
                 ' The icon is 20x20 at 4 px from the left, and text starts 28 px in. With a cell
                 ' height of 30, the icon top is Y + 5.
                 Dim imageTop As Integer = CInt(e.Bounds.Y + (e.Bounds.Height - imageSize) / 2)
+                If img Is Nothing Then img = New Bitmap(1, 1)
                 ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, img, New Rectangle(imageLeft, imageTop, imageSize, imageSize), Color.Black)
                 img.Dispose()
 
@@ -597,7 +623,9 @@ Namespace WelroDex
                 textFormat.LineAlignment = StringAlignment.Center
                 Dim textLeft As Integer = imageLeft + imageSize + imageGap
                 Dim textWidth As Integer = e.Bounds.Right - imageLeft - imageSize - imageGap
-                e.Graphics.DrawString(cellText, Me._FontCustom, New SolidBrush(textColor), New Rectangle(textLeft, e.Bounds.Y, textWidth, e.Bounds.Height), textFormat)
+                Using textBrush As New SolidBrush(textColor)
+                    e.Graphics.DrawString(cellText, Me._FontCustom, textBrush, New Rectangle(textLeft, e.Bounds.Y, textWidth, e.Bounds.Height), textFormat)
+                End Using
             Else
                 Dim textBounds As Rectangle = e.Bounds
                 If Me._padleft Then
@@ -607,8 +635,12 @@ Namespace WelroDex
                     textFormat.Alignment = StringAlignment.Center
                 End If
                 textFormat.LineAlignment = StringAlignment.Center
-                e.Graphics.DrawString(e.SubItem.Text, Me._FontCustom, New SolidBrush(textColor), textBounds, textFormat)
+                Using textBrush As New SolidBrush(textColor)
+                    e.Graphics.DrawString(e.SubItem.Text, Me._FontCustom, textBrush, textBounds, textFormat)
+                End Using
             End If
+            linePen.Dispose()
+            textFormat.Dispose()
         End Sub
 
         ''' <summary>
