@@ -145,13 +145,15 @@ Namespace WelroDex
         ' Only the width pass below decides the returned font.
         Do Until s.Height >= radius - 1
             'Increase the Text until it == at least the Radius - 1
-            newFont = New Font(newFont.FontFamily, tempSize, fntFont.Style)
+            newFont.Dispose()
+            newFont = New Font(fntFont.FontFamily, tempSize, fntFont.Style)
             tempSize = tempSize + 0.5
             s = g.MeasureString(intCount, newFont, radius, sf)
         Loop
 
         'reset tempsize and measure the width
         tempSize = 1.5
+        newFont.Dispose()
         newFont = New Font(fntFont.FontFamily, tempSize, fntFont.Style)
         s = g.MeasureString(intCount, newFont, New Size(radius, radius))
         ' Grows the font in 0.5 point steps from 1.5 until the unwrapped number spans the radius
@@ -159,7 +161,8 @@ Namespace WelroDex
         ' point font at once.
         Do Until s.Width >= radius - 1
             'Increase the Text until it == at least the Radius - 1
-            newFont = New Font(newFont.FontFamily, tempSize, fntFont.Style)
+            newFont.Dispose()
+            newFont = New Font(fntFont.FontFamily, tempSize, fntFont.Style)
             tempSize = tempSize + 0.5
             s = g.MeasureString(intCount, newFont, New Size(radius, radius))
         Loop
@@ -192,7 +195,7 @@ Namespace WelroDex
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
         'draw Image (resized to fit the NotifyIcon Control)
-        Global.ColorImaging.UiHelpers.DrawImageWithReplacedColor(g, imgIcon, New Rectangle(pad.Left, pad.Top, Me.Width - pad.Right, Me.Height - pad.Bottom), Color.FromArgb(0, 0, 0, 0))
+        Global.ColorImaging.UiHelpers.DrawImageWithReplacedColor(g, imgIcon, New Rectangle(pad.Left, pad.Top, Me.Width - pad.Left - pad.Right, Me.Height - pad.Top - pad.Bottom), Color.FromArgb(0, 0, 0, 0))
 
         'Count
         If intCount > 0 Then
@@ -200,18 +203,23 @@ Namespace WelroDex
             Dim radius As Integer = PercentageOfNumber(intPCount, Me.Height)
             ' The badge is a square of side radius, placed at the point from
             ' CountLocationPercentage.
-            Dim CircleRect As New Rectangle(pntCount.X, pntCount.Y, radius, radius)
-            g.FillPie(New SolidBrush(colBack), CircleRect, 0, 360)
+            Dim CircleRect As New Rectangle(PercentageOfNumber(pntCount.X, Me.Width), PercentageOfNumber(pntCount.Y, Me.Height), radius, radius)
+            Using backBrush As New SolidBrush(colBack)
+                g.FillPie(backBrush, CircleRect, 0, 360)
+            End Using
 
             'Get the string rendered via the g.DrawString function
 
-            Dim st As New StringFormat
+            Using st As New StringFormat
             ' Centring both ways in the badge square keeps the number in the middle of the circle.
             st.LineAlignment = StringAlignment.Center
             st.Alignment = StringAlignment.Center
 
             'Draw the icon
-            g.DrawString(intCount, AutoFontSize(g, radius, st), New SolidBrush(colFore), CircleRect, st)
+            Using countFont As Font = AutoFontSize(g, radius, st), foreBrush As New SolidBrush(colFore)
+                g.DrawString(intCount, countFont, foreBrush, CircleRect, st)
+            End Using
+            End Using
         End If
     End Sub
 #End Region
