@@ -53,7 +53,7 @@ Partial Public Class NewNumericUpDown
         End Set
     End Property
 
-    Private Max As Decimal
+    Private Max As Decimal = 100D
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Visible),
     EditorBrowsable(EditorBrowsableState.Always),
@@ -74,10 +74,10 @@ Partial Public Class NewNumericUpDown
     ''' becomes Min only when Min is positive, and otherwise stays empty.
     ''' </summary>
     Private Sub CheckMinMaxLimits()
-        Dim Num As Single
+        Dim Num As Decimal
         Dim IsNum As Boolean
         If C1NumericEdit1.Text <> "" Then
-            Num = 0.0F
+            Num = 0D
             Try
                 ' When the conversion fails, Num stays 0 and is clamped like any other value.
                 Num = C1NumericEdit1.Text
@@ -105,7 +105,7 @@ Partial Public Class NewNumericUpDown
     End Sub
 
     Private Sub C1NumericEdit1_ValueChanged(sender As Object, e As EventArgs) Handles C1NumericEdit1.ValueChanged
-        If C1NumericEdit1.Text = "" Then MyBase.Value = 0 : Exit Sub
+        If C1NumericEdit1.Text = "" Then MyBase.Value = Math.Min(Math.Max(0D, MyBase.Minimum), MyBase.Maximum) : Exit Sub
         MyBase.ResetText()
         MyBase.Value = C1NumericEdit1.Text
 
