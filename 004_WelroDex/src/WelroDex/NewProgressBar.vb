@@ -28,8 +28,9 @@ Public Class NewProgressBar
                 If rec.Width = 0 Then
                     rec.Width = 1
                 End If
-                Dim b As New SolidBrush(Me.ForeColor)
-                g.FillRectangle(b, pad, pad, rec.Width, rec.Height)
+                Using b As New SolidBrush(Me.ForeColor)
+                    g.FillRectangle(b, pad, pad, rec.Width, rec.Height)
+                End Using
                 e.Graphics.DrawImage(bmp, 0, 0)
                 bmp.Dispose()
             End Using
