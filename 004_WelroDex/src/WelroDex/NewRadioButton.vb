@@ -207,15 +207,18 @@ Public Class NewRadioButton
         If _mouseDown Then
             If DoColouring Then
                 DrawRoundedRectangle(Me, e.Graphics, Color.Gray, BevelRadius)
+            Else
+                DrawRoundedRectangle(Me, e.Graphics, Color.LightGray, BevelRadius)
             End If
-
-            DrawRoundedRectangle(Me, e.Graphics, Color.LightGray, BevelRadius)
         End If
 
         ' Centres the image vertically: Height 33 with size 21 gives y = 6.
         ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, buttonImage, New Rectangle(ButtonImageStartLocationX, Math.Round((Me.Height - Me.radio_button_size.Height) / 2), Me.radio_button_size.Width, Me.radio_button_size.Height), ForeColourer)
 
-        e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(ForeColourer), MyRect, MyString)
+        Using ForeBrush As New SolidBrush(ForeColourer)
+            e.Graphics.DrawString(Me.Text, Me.Font, ForeBrush, MyRect, MyString)
+        End Using
+        MyString.Dispose()
 
     End Sub
 
@@ -251,7 +254,6 @@ Public Class NewRadioButton
         Static ChangingFont As Boolean = False
 
         If ChangingFont Then
-            ChangingFont = False
             Return
         End If
 
@@ -260,6 +262,7 @@ Public Class NewRadioButton
         Dim NewFont As Font = Me.Font
         AppSettings.ControlHelpers.EnsureMontserratFont(NewFont)
         Me.Font = NewFont
+        ChangingFont = False
 
     End Sub
 
@@ -281,6 +284,7 @@ Public Class NewRadioButton
         AddHandler Me.MouseLeave, AddressOf OrbButton_MouseLeave
         AddHandler Me.MouseDown, AddressOf NewRadioButton_MouseDown
         AddHandler Me.MouseUp, AddressOf NewRadioButton_MouseUp
+        AddHandler Me.FontChanged, AddressOf NewRadioButton_FontChanged
     End Sub
 
 End Class
