@@ -199,7 +199,9 @@ Public Class NewRosterDatePicker
     Private Sub NewRosterDatePicker_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         If ENABLE_REBRAND Then
             ' One pixel wide at x = 0, running the full height.
-            e.Graphics.DrawLine(New Pen(REBRAND_ALT_ROW, 1), 0, 0, 0, Height)
+            Using borderPen As New Pen(REBRAND_ALT_ROW, 1)
+                e.Graphics.DrawLine(borderPen, 0, 0, 0, Height)
+            End Using
         End If
     End Sub
 
