@@ -78,7 +78,10 @@ Public Class NewTextBox
             If value = "" Then
                 If Not Me._HintText = "" Then
                     value = Me._HintText
+                    Me.C1TextBox1.ForeColor = Color.FromArgb(255, 127, 127, 127)
                 End If
+            ElseIf Not Me._HintText = "" Then
+                Me.C1TextBox1.ForeColor = Me.ForeColor
             End If
             Me.C1TextBox1.Text = value
         End Set
@@ -193,9 +196,9 @@ Public Class NewTextBox
         ' The folder is built from the parent of the system folder, not the system folder itself.
         Dim folder As String = System.IO.Directory.GetParent(Environment.GetFolderPath(Environment.SpecialFolder.System)).FullName & StringTable.StringTable.GetMessageText(445200)
         Dim startInfo As New ProcessStartInfo()
-        startInfo.RedirectStandardOutput = True
-        startInfo.RedirectStandardError = True
-        ' Redirecting output and error needs UseShellExecute set to False.
+        startInfo.RedirectStandardOutput = False
+        startInfo.RedirectStandardError = False
+        ' CreateNoWindow needs UseShellExecute set to False.
         startInfo.UseShellExecute = False
         startInfo.CreateNoWindow = True
         startInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -205,6 +208,7 @@ Public Class NewTextBox
         keyboardProcess.StartInfo = startInfo
         keyboardProcess.EnableRaisingEvents = True
         keyboardProcess.Start()
+        keyboardProcess.Dispose()
     End Sub
 
     Public Overloads Sub SelectAll()
@@ -250,8 +254,8 @@ Public Class NewTextBox
             Dim tmpCurrent As String
             tmpCurrent = _HintText
             ' Whitespace-only hints are stored as "", which turns the hint off.
-            If Not value.Trim = Nothing Then
-                If Not value = Nothing Then
+            If value IsNot Nothing AndAlso Not value.Trim = Nothing Then
+                If Not value = Nothing AndAlso (Me.C1TextBox1.Text = "" OrElse Me.C1TextBox1.Text = tmpCurrent) Then
                     Me.C1TextBox1.ForeColor = Color.FromArgb(255, 127, 127, 127)
                 End If
             Else
