@@ -88,9 +88,9 @@ Public Class NewTitleBar
             ' rounds to 34 (ties to even).
             nlbTitle.Location = New Point((Me.Width / 2 - ((nlbTitle.Width + picIcon.Width) / 2)), Me.Height / 2 - nlbTitle.Height / 2)
         ElseIf Me._IconVisible <> ICON_VISIBLE.No Then
-            ' Adds the bar's own Left, so the title shifts with the bar's position in its parent.
-            ' At Left 0 with a 37-wide icon it starts at 41.
-            nlbTitle.Location = New Point(Me.Left + picIcon.Width + 4, Me.Height / 2 - nlbTitle.Height / 2)
+            ' Measured in the bar's own coordinates, so the bar's position in its parent does not
+            ' matter. With a 37-wide icon it starts at 41.
+            nlbTitle.Location = New Point(picIcon.Width + 4, Me.Height / 2 - nlbTitle.Height / 2)
         Else
             nlbTitle.Location = New Point(10, Me.Height / 2 - nlbTitle.Height / 2)
         End If
