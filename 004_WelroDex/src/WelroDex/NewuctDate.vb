@@ -64,7 +64,7 @@ Partial Public Class NewuctDate
             If Not mbUseExtendedFormat Then
                 Me.ndtMain.Text = Format(d, "d")
             Else
-                Me.ndtMain.Text = Format(d, "Short")
+                Me.ndtMain.Text = Format(d, "Short Date")
             End If
         Catch ex As Exception
             Me.ndtMain.Text = ""
