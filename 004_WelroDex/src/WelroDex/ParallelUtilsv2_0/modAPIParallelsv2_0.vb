@@ -49,7 +49,7 @@ Public Module modAPIParallelsv2_0
     Public Function ConvertGlobalSettingsToParallelSettings(GlobalSettings As clGlobalSettings) As clGlobalSettings
         ConvertGlobalSettingsToParallelSettings = Clone(Of clGlobalSettings)(GlobalSettings)
         ConvertGlobalSettingsToParallelSettings.MYOB = GlobalSettings.Parallel
-        ConvertGlobalSettingsToParallelSettings.StoreMapping = GlobalSettings.StoreMapping
+        ConvertGlobalSettingsToParallelSettings.StoreMapping = GlobalSettings.ParallelStoreMapping
         ConvertGlobalSettingsToParallelSettings.Meridian = GlobalSettings.ParallelMeridian
         ConvertGlobalSettingsToParallelSettings.ListOF_CustomAccrualImportLayout = GlobalSettings.ParallelListOF_CustomAccrualImportLayout
     End Function
@@ -423,9 +423,9 @@ Public Module modAPIParallelsv2_0
             Exit Function
         End If
 
-        ' This message box is not gated by SuppressAllErrorMessages, unlike the one in Read.
+        ' This message box is gated by SuppressAllErrorMessages, like the one in Read.
         If Not q.Succeeded Then
-            MessageBox.Show(Form, q.Message, My.Application.Info.AssemblyName)
+            If Not SuppressAllErrorMessages Then MessageBox.Show(Form, q.Message, My.Application.Info.AssemblyName)
             Write = False
             Exit Function
         End If
