@@ -273,7 +273,7 @@ Namespace WelroDex
         End Function
 
         ''' <summary>
-        ''' Always returns True, whether or not the user picks a file.
+        ''' Returns False if the user cancels the file dialog, otherwise True.
         ''' </summary>
         Public Function Initialise(ByRef Form As Windows.Forms.Form, Mappings As clGlobalSettings.MyobSettings, ByRef inoutPreviousPath As String, PeriodEndDate As Date) As Boolean Implements IAppInfo.Initialise
             ParentForm = Form
@@ -303,6 +303,8 @@ Namespace WelroDex
                 inoutPreviousPath = My.Computer.FileSystem.GetParentPath(saveFileDialog1.FileName)
 
                 DetailProvider.FilePath = saveFileDialog1.FileName
+            Else
+                Return False
             End If
 
             Return True
