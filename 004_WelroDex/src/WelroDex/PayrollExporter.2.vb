@@ -27,7 +27,7 @@ Partial Public Class PayrollExporter
     ''' <summary>
     ''' Runs one export for the period starting StartDate and returns the detail report. outSuccess
     ''' reports the result, and outprnCorrections receives the corrections report. If DB.Initialise
-    ''' fails, it returns at once with an empty report and FinaliseStore is not called.
+    ''' fails, it returns at once with outSuccess False and FinaliseStore is not called.
     ''' </summary>
     Function PerformExport(ByRef Form As Form, ByVal RunningParallel As Boolean, ByVal GarvidexSettings As clGarviDexSettings, ByVal Mappings As clGlobalSettings.MyobSettings, _
                                         ByRef inoutParentFilePath As String, ByVal payDetUse As ObsaTo.Core.PayDetails, ByVal stfAPI As ObsaTo.Core.StaffList, ByVal subUse As clSubmittedItem, ByRef outSuccess As Boolean, UserID As String, Password As String, JobSplitType As _comodMain.enumJobSplitType, RegLine1 As String, _
@@ -177,7 +177,10 @@ Step10:
                     If MessageDialogs.MessageBoxCompat.ShowMessage(Form, CStr(sMessage & WrapIndex(126368)), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Nothing) = DialogResult.Yes Then
                         sMessage = ""
                         DB = New clDB_Reckon_IIF_File
-                        DB.Initialise(Form, Mappings, inoutParentFilePath, StartDate.AddDays(IIf(GarviDex.FortnightlyTimesheet, 13, 6)))
+                        If Not DB.Initialise(Form, Mappings, inoutParentFilePath, StartDate.AddDays(IIf(GarviDex.FortnightlyTimesheet, 13, 6))) Then
+                            outSuccess = False
+                            Return prnDetail
+                        End If
                         ' Reruns from Step10 against the IIF file store, which recomputes the site
                         ' name and the HR3 file cleanup. The outcome of that second export decides
                         ' outSuccess.
