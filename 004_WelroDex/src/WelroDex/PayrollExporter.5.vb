@@ -451,8 +451,8 @@ Partial Public Class PayrollExporter
                     If MYOBJobNumber <> "" AndAlso arJOBS.Contains(MYOBJobNumber) = False AndAlso CompleteList.Contains(MYOBJobNumber) = False Then CompleteList.Add(MYOBJobNumber)
 
                     If CompleteList.Count > 0 Then
-                        Dim TheJobList As String = CompleteList(0)
-                        For K As Integer = 1 To CompleteList.Count - 1
+                        Dim TheJobList As String = ""
+                        For K As Integer = 0 To CompleteList.Count - 1
 
                             'Check if we are dept or role as this will mean we will see if we need to translate the dept code into the MYOB Job number.
                             If JobSplitType = enumJobSplitType.DEPARTMENT Then
@@ -482,7 +482,7 @@ Partial Public Class PayrollExporter
                                 End If
                             End If
 
-                            TheJobList = TheJobList & StringTable.StringTable.GetMessageText(16830) & CompleteList(K)
+                            TheJobList = TheJobList & If(K = 0, "", StringTable.StringTable.GetMessageText(16830)) & CompleteList(K)
                         Next
                         If eMess <> "" Then eMess = eMess & StringTable.StringTable.GetMessageText(72780)
                         eMess = eMess & StringTable.StringTable.GetMessageText(129252) & DB.App_Title & StringTable.StringTable.GetMessageText(129348) & TheJobList
@@ -693,6 +693,7 @@ Partial Public Class PayrollExporter
                                                     ClonedsubmitTS.Rows(J).Adjustments(M) += HoursDayPC
                                                 Else  'The adjustment is just simply added as normal.
                                                     arSingles(M) += HoursDayPC + Adj
+                                                    ClonedsubmitTS.Rows(J).Adjustments(M) = 0
                                                 End If
                                             End If
 
@@ -812,7 +813,7 @@ Partial Public Class PayrollExporter
                                     If pos <> -1 AndAlso EmployeeInfo(pos).PaidWeekly = True Then
                                         mPrint = mPrint & IIf(mPrint = "", "", StringTable.StringTable.GetMessageText(4824)) & stfItem.Surname & StringTable.StringTable.GetMessageText(12144) & stfItem.FirstName & StringTable.StringTable.GetMessageText(12144) & TermStr & StringTable.StringTable.GetMessageText(12144) & "" & StringTable.StringTable.GetMessageText(12144)
                                         mPrint = mPrint & StringTable.StringTable.GetMessageText(127730) & Format(Now, StringTable.StringTable.GetMessageText(22826)) & StringTable.StringTable.GetMessageText(127756) & My.Application.Info.AssemblyName & StringTable.StringTable.GetMessageText(127768) & ReplaceSeparators(_registrationLine1) & If(_registrationLine2 = "", "", StringTable.StringTable.GetMessageText(16830) & ReplaceSeparators(_registrationLine2)) & StringTable.StringTable.GetMessageText(16844)
-                                        mPrint = mPrint & StringTable.StringTable.GetMessageText(12144) & Format(StartDate, StringTable.StringTable.GetMessageText(127804)) & StringTable.StringTable.GetMessageText(130142)
+                                        mPrint = mPrint & StringTable.StringTable.GetMessageText(12144) & Format(StartDate.AddDays(7), StringTable.StringTable.GetMessageText(127804)) & StringTable.StringTable.GetMessageText(130142)
 
                                         'Pass the value for a "-1" in the call to Write_Timesheet; this shows this is the first info line of the timesheet.
                                         If DB.Write_Timesheet(_registrationLine1, _registrationLine2, GarvidexSettings.PayrollFormat, Mappings, stfAPI.Items(arStaffIDs(J)), payDetUse, 0, 1, -1, MyOBRecordID, TermStr, StartDate.AddDays(7), -1,
