@@ -89,11 +89,11 @@ Partial Public Class PayrollExporter
                                             Dim dblSpanMinutes As Double = GetPeriodMinutes(oSplit.SplitColumnMinutes(intColumnLoop).rawSpans(intSpanLoop))
 
                                             If dblMinutes <= dblSpanMinutes Then
-                                                oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan = -dblMinutes
+                                                oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan -= dblMinutes
                                                 dblLeftMinutes = 0
                                                 Exit For
                                             Else
-                                                oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan = -dblSpanMinutes
+                                                oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan -= dblSpanMinutes
                                                 dblLeftMinutes -= dblSpanMinutes
                                             End If
                                         Next
@@ -105,7 +105,7 @@ Partial Public Class PayrollExporter
                                             dblLeftMinutes -= oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan
                                             oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan = 0
                                         Else
-                                            oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan = -dblLeftMinutes
+                                            oSplit.SplitColumnMinutes(intColumnLoop).rawMinsNoSpan -= dblLeftMinutes
                                             dblLeftMinutes = 0
                                         End If
                                     End If
@@ -164,7 +164,7 @@ Partial Public Class PayrollExporter
                             If dblLeftMinutes = 0 Then Exit For
                         Next
 
-                        If dblLeftMinutes = 0 Then Exit For
+                        If dblLeftMinutes = 0 Then Continue For
                     End If
                 Next
             Next
