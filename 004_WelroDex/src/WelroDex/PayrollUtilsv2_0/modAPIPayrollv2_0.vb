@@ -250,9 +250,8 @@ Namespace WelroDex.PayrollUtilsv2_0
                     End If
                 End If
                 ' Otherwise the USI must be exactly 11 digits, a hyphen and a three-digit suffix.
-                ' 000 never matches, and a 0 in the middle of the suffix only matches after a
-                ' leading 0, so -001 to -099 all pass.
-                Return Text.RegularExpressions.Regex.IsMatch(USI, "^\d{11}-([0]{2}[1-9]|[0]{1}[1-9][0-9]|[0-9][1-9][0-9]{1})$")
+                ' 000 never matches, and -001 to -999 all pass.
+                Return Text.RegularExpressions.Regex.IsMatch(USI, "^\d{11}-([0]{2}[1-9]|[0]{1}[1-9][0-9]|[1-9][0-9]{2})$")
             Else
                 Return True
             End If
@@ -436,9 +435,9 @@ Namespace WelroDex.PayrollUtilsv2_0
         ''' </summary>
         ''' <returns>True if the mapping string could be decoded.</returns>
         Public Function DecodePayrollMappingString(ByVal MappingString As String, ByRef outPayslipText As String, ByRef outPayrollMappingType As Core.PayrollMappingType, ByRef outSubType As Object, ByRef outRemunerationType As Core.RemunerationType, ByRef outIncomeSubType As Object, ByRef outSuperApplies As Boolean, ByRef outPAYGWApplies As Boolean, ByRef outError As String) As Boolean
-            ' Values shorter than two characters are rejected with the 12156 message before the
+            ' Values shorter than three characters are rejected with the 12156 message before the
             ' flag characters are read.
-            If MappingString.Length < 2 Then
+            If MappingString.Length < 3 Then
                 outError = GetResourceString(12156)
                 Return False
             End If
