@@ -506,6 +506,7 @@ _WriteFail:
         Dim tSiteName As String
         Dim tOrigPubHols As PubHols
         Dim tChangedPubHols As PubHols
+        Dim tError As String
         Write(WL, SiteName, Area, OrigPubHols, ChangedPubHols, outError)
 
         ' Now Process Locked Sites, but ONLY if this is a Payroll Bureau
@@ -522,12 +523,16 @@ _WriteFail:
                             tOrigPubHols = New PubHols
                             tChangedPubHols = New PubHols
                             ' The read result is not checked before the write.
-                            Read(WL, tSiteName, Area, tOrigPubHols, tChangedPubHols, outError)
+                            tError = ""
+                            Read(WL, tSiteName, Area, tOrigPubHols, tChangedPubHols, tError)
+                            AppendError(outError, tError)
                             ' Each site keeps its own original set from the read, but its changed
                             ' set becomes a fresh clone of the edited set, so no two sites share
                             ' one object.
                             tChangedPubHols = Clone(tPubHols)
-                            Write(WL, tSiteName, Area, tOrigPubHols, tChangedPubHols, outError)
+                            tError = ""
+                            Write(WL, tSiteName, Area, tOrigPubHols, tChangedPubHols, tError)
+                            AppendError(outError, tError)
                         End If
                     End If
                     tSite = Nothing
@@ -535,6 +540,12 @@ _WriteFail:
             End If
         End If
 
+    End Sub
+
+    Private Sub AppendError(ByRef outError As String, ByVal tError As String)
+        If tError <> "" Then
+            outError &= If(outError = "", "", StringResources2.StringTable.GetMessageText(4824)) & tError
+        End If
     End Sub
 
 
