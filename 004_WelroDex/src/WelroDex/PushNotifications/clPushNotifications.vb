@@ -118,7 +118,7 @@ Namespace WelroDex.PushNotifications
             Me.Action = UpdateActions.Update
         End Sub
         Public Function MakeSiteId() As String
-            Return Format(Now, "yyyyMMddhhmmss")
+            Return Format(Now, "yyyyMMddHHmmss")
         End Function
         ''' <summary>
         ''' SendTo is replaced, not merged. Action is not copied and keeps its current value.
@@ -211,13 +211,14 @@ Namespace WelroDex.PushNotifications
                 End Try
                 encodedData = System.Text.Encoding.UTF8.GetBytes(cJSON) 'must be bytes
                 request.ContentType = "application/json"
-                request.Headers.Add("Authorization: Basic " + userpass)
+                request.Headers.Add("Authorization: Basic " + Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(userpass)))
                 ' Length in bytes, not characters: "é" is one character but two UTF-8 bytes. It
                 ' must be set before GetRequestStream.
                 request.ContentLength = encodedData.Length
-                Dim PostStream As IO.Stream = request.GetRequestStream()
-                PostStream.Write(encodedData, 0, encodedData.Length)
-                PostStream.Close()
+                Using PostStream As IO.Stream = request.GetRequestStream()
+                    PostStream.Write(encodedData, 0, encodedData.Length)
+                    PostStream.Close()
+                End Using
                 Dim response As HttpWebResponse = request.GetResponse
                 Console.WriteLine(response.StatusDescription)
                 Using Sr As IO.Stream = response.GetResponseStream
