@@ -75,8 +75,8 @@ Namespace WelroDex.PushNotifications
 
         ''' <summary>
         ''' outError must be Nothing or empty on entry, because any text already in it counts as a
-        ''' failed token request. A True result can still come with tokens in failedDeviceList, so
-        ''' callers must check both.
+        ''' failed token request. A True result can still come with tokens in failedDeviceList and
+        ''' with per-token send failures in outError, so callers must check all three.
         ''' </summary>
         Public Function SendPushNotifications(ByRef outError As String, ByRef failedDeviceList As List(Of String), pushNotificationData As PushNotificationData) As Boolean Implements IPushNotificationService.SendPushNotifications
 
@@ -113,7 +113,31 @@ Namespace WelroDex.PushNotifications
                 Try
                     Dim strNotificationMessageJSON As String = JSONUtils.JSON_Serialise(item)
 
-                    Dim wcfResponse As Object = JSONUtils.JSON_Deserialise(SendServerWebRequestHTTPS(_firebaseApiUrl, strNotificationMessageJSON, accessToken, outError), GetType(Object))
+                    Dim sendError As String = ""
+                    Dim sendResponseText As String = SendServerWebRequestHTTPS(_firebaseApiUrl, strNotificationMessageJSON, accessToken, sendError)
+
+                    If Not sendError = "" Then
+                        ' Only a token the service reports as unregistered is handed back for removal;
+                        ' other failures (network, server, quota) keep the token.
+                        If sendResponseText.Contains("UNREGISTERED") Then
+                            If (failedDeviceList Is Nothing) Then
+                                failedDeviceList = New List(Of String)
+                            End If
+
+                            If Not failedDeviceList.Contains(item.message.token) Then
+                                failedDeviceList.Add(item.message.token)
+                            End If
+                        End If
+
+                        If (Not outError = "") Then
+                            outError += vbCrLf
+                        End If
+                        outError += $"Push Notification failed for {item.message.token}: {sendError}"
+
+                        Continue For
+                    End If
+
+                    Dim wcfResponse As Object = JSONUtils.JSON_Deserialise(sendResponseText, GetType(Object))
 
                     If (wcfResponse IsNot Nothing) Then
                         If TypeOf wcfResponse Is Dictionary(Of String, Object) Then
@@ -171,7 +195,12 @@ Namespace WelroDex.PushNotifications
                 dict_Payload("grant_type") = "urn:ietf:params:oauth:grant-type:jwt-bearer"
                 dict_Payload("assertion") = jwtToken
 
-                Dim response As Object = JSONUtils.JSON_Deserialise(SendServerWebRequestHTTPS(_googleKeyUrl, dict_Payload, "", outError), GetType(Object))
+                Dim tokenResponseText As String = SendServerWebRequestHTTPS(_googleKeyUrl, dict_Payload, "", outError)
+                If Not outError = "" Then
+                    Return accessToken
+                End If
+
+                Dim response As Object = JSONUtils.JSON_Deserialise(tokenResponseText, GetType(Object))
                 accessToken = response("access_token").ToString()
             Catch ex As Exception
                 outError = ex.Message
@@ -412,12 +441,12 @@ Namespace WelroDex.PushNotifications
                         ' reads must not be reordered.
                         param.Modulus = ReadByteArrayFromPrivateKey(binr, "modulus")
                         param.Exponent = ReadByteArrayFromPrivateKey(binr, "publicExponent")
-                        param.D = ReadByteArrayFromPrivateKey(binr, "privateExponent")
-                        param.P = ReadByteArrayFromPrivateKey(binr, "prime1")
-                        param.Q = ReadByteArrayFromPrivateKey(binr, "prime2")
-                        param.DP = ReadByteArrayFromPrivateKey(binr, "exponent1")
-                        param.DQ = ReadByteArrayFromPrivateKey(binr, "exponent2")
-                        param.InverseQ = ReadByteArrayFromPrivateKey(binr, "coefficient")
+                        param.D = PadToLength(ReadByteArrayFromPrivateKey(binr, "privateExponent"), param.Modulus.Length)
+                        param.P = PadToLength(ReadByteArrayFromPrivateKey(binr, "prime1"), (param.Modulus.Length + 1) \ 2)
+                        param.Q = PadToLength(ReadByteArrayFromPrivateKey(binr, "prime2"), (param.Modulus.Length + 1) \ 2)
+                        param.DP = PadToLength(ReadByteArrayFromPrivateKey(binr, "exponent1"), (param.Modulus.Length + 1) \ 2)
+                        param.DQ = PadToLength(ReadByteArrayFromPrivateKey(binr, "exponent2"), (param.Modulus.Length + 1) \ 2)
+                        param.InverseQ = PadToLength(ReadByteArrayFromPrivateKey(binr, "coefficient"), (param.Modulus.Length + 1) \ 2)
 
                     End Using
 
@@ -453,6 +482,16 @@ Namespace WelroDex.PushNotifications
             End If
 
             Return valueBytes
+        End Function
+
+        Private Function PadToLength(valueBytes As Byte(), length As Integer) As Byte()
+            If valueBytes.Length >= length Then
+                Return valueBytes
+            End If
+
+            Dim paddedBytes As Byte() = New Byte(length - 1) {}
+            Array.Copy(valueBytes, 0, paddedBytes, length - valueBytes.Length, valueBytes.Length)
+            Return paddedBytes
         End Function
 
         Private Function ReadLength(ByVal pBinaryReader As BinaryReader) As Integer
