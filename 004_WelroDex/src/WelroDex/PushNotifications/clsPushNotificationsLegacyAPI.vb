@@ -55,7 +55,7 @@ Public Class clsPushNotificationsLegacyAPI
         ' The source is registered on first use only, which needs administrative rights; later
         ' calls reuse it.
         If EventLog.SourceExists(sSource, sMachine) = False Then
-            EventLog.CreateEventSource(sSource, sMachine)
+            EventLog.CreateEventSource(sSource, sLog)
         End If
 
         _EventLog = New EventLog(sLog, sMachine, sSource)
