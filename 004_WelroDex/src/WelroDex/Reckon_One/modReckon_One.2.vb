@@ -19,7 +19,7 @@ Partial Public Module modReckon_One
         Dim pgnum As Integer = 0
 
         If Not SendApiRequest(form, CStr(GetStringResource(276406)), CStr(GetStringResource(25018)), LoadingText, False, Nothing, outError, False, 1, 0, False, False) Then
-            Return True
+            Return False
         End If
         LeaveCats1 = JSONUtils.JSON_Deserialise(Of List(Of modReckon_One.LeaveCats))(LoadingText)
 
