@@ -62,7 +62,6 @@ Partial Public Module modReckon_One
         ' The first page already covered entries 0 to 49, so paging starts at 50 and grows by 50
         ' each pass: 50, 100, 150.
         Dim skip As Integer = 50
-        Dim payCats As List(Of PayCats)
 
         ' Besides getMore being cleared, the loop also ends by returning on a failed request or on
         ' a match.
@@ -81,9 +80,9 @@ Partial Public Module modReckon_One
                 Return False
             End If
 
-            payCats = JSON_Deserialise(Of List(Of PayCats))(dataStr)
+            outPayRuns = JSON_Deserialise(Of List(Of PayRuns))(dataStr)
 
-            If dataStr.Contains(CStr(GetStringResource(276316))) AndAlso payCats.Count <> 50 Then
+            If dataStr.Contains(CStr(GetStringResource(276316))) AndAlso outPayRuns.Count >= 50 Then
                 skip += 50
             Else
                 getMore = False
