@@ -81,7 +81,7 @@ Public Class ReportGenSampleCollector
                     With .Rows(.Rows.Count - 1)
                         ' This is read after AddItem, so it is the new row's index.
                         Dim i = grdSiteList.Rows.Count - 1
-                        .Item(0) = "Select All"
+                        .Item(0) = True
                         .Item(1) = site.Name
                         Dim wSiteCloud As New clGarviDexSettings.clSite
                         wSiteCloud.FullSiteName = site.Name
@@ -92,7 +92,8 @@ Public Class ReportGenSampleCollector
                         grdSiteList.SetUserData(i, 0, wSiteCloud)
                     End With
                 Catch ex As Exception
-                    'DO NOTHING
+                    ' The incomplete row is removed so no row is left without its site.
+                    .Rows.Count -= 1
                 End Try
             Next
 
