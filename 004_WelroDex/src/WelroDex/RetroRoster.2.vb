@@ -177,7 +177,7 @@ Partial Public Class RetroRoster
 
         ' This walks down from the current row while the key column still matches. With the cursor
         ' on row 0, the R > 0 test stops the walk before it starts.
-        While CmpTmp = ColString And R > 0
+        While CmpTmp = ColString And R > 0 And R < grdRoster.Rows.Count
             CmpTmp = CStr(grdRoster(R, StringResources2.StringTable.GetMessageText(537026)))
             R = R + 1
         End While
