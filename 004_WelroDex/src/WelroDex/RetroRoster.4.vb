@@ -32,7 +32,7 @@ Partial Public Class RetroRoster
             If tempRow < 0 Then
                 tempRow = .AddItem("").Index
                 Dim StaffName As String = ""
-                If RosterHelpers.CurrentStaff.IndexOf(Staffcode, True) > 0 Then
+                If RosterHelpers.CurrentStaff.IndexOf(Staffcode, True) >= 0 Then
                     StaffName = RosterHelpers.CurrentStaff(RosterHelpers.CurrentStaff.IndexOf(Staffcode, True)).FullName(True, True, True, False)
                 End If
                 WhichGrid(tempRow, "Staff") = StaffName
@@ -56,7 +56,11 @@ Partial Public Class RetroRoster
                 ' The walk ran past the last row, so a new row is appended.
                 If tempRow = .Rows.Count Then
                     tempRow = .AddItem("").Index
-                    WhichGrid(tempRow, "Staff") = RosterHelpers.CurrentStaff(RosterHelpers.CurrentStaff.IndexOf(Staffcode, True)).FullName(True, True, True, False)
+                    If RosterHelpers.CurrentStaff.IndexOf(Staffcode, True) >= 0 Then
+                        WhichGrid(tempRow, "Staff") = RosterHelpers.CurrentStaff(RosterHelpers.CurrentStaff.IndexOf(Staffcode, True)).FullName(True, True, True, False)
+                    Else
+                        WhichGrid(tempRow, "Staff") = Staffcode
+                    End If
                     WhichGrid(tempRow, "StaffCode") = Staffcode
                 ElseIf WhichGrid(NextRow, "Code") <> Staffcode Then
                     tempRow = .AddItem("", tempRow).Index
@@ -110,7 +114,7 @@ Partial Public Class RetroRoster
             If y < 0 Then
                 y = .AddItem("").Index
                 tempStaff = ""
-                If RosterHelpers.CurrentStaff.IndexOf(StaffCode, True) > 0 Then
+                If RosterHelpers.CurrentStaff.IndexOf(StaffCode, True) >= 0 Then
                     tempStaff = RosterHelpers.CurrentStaff(RosterHelpers.CurrentStaff.IndexOf(StaffCode, True)).FullName(True, True, True, False)
                 End If
                 grdStaff.Item(y, "Staff") = tempStaff
