@@ -85,7 +85,9 @@ Partial Public Class RosterStrip
 
             ' The fill sits 3 pixels down unless the top border is off, and is 4 pixels shorter
             ' only when both borders are kept.
-            gr.FillRectangle(New SolidBrush(Colour), x + .Left, y + If(NoTopBorder, 0, 3), .Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 4))
+            Using FillBrush As New SolidBrush(Colour)
+                gr.FillRectangle(FillBrush, x + .Left, y + If(NoTopBorder, 0, 3), .Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 4))
+            End Using
 
             ' During a capture the outline is not inset and is drawn in light grey instead of
             ' black.
@@ -107,6 +109,8 @@ Partial Public Class RosterStrip
             Else
                 gr.DrawRectangle(Pen, Rect)
             End If
+
+            If Pen IsNot Pens.Black Then Pen.Dispose()
 
         End With
     End Sub
@@ -148,7 +152,9 @@ Partial Public Class RosterStrip
                     If Width > 0 Then
                         ' Overtime fills the lower half, e.g. Height 30 gives top y+14 and height
                         ' 14.
-                        gr.FillRectangle(New SolidBrush(mIndicators(i).HighlightColor), x1, y + CInt((Height - 2) / 2), Width, CInt((Height - 2) / 2))
+                        Using OTBrush As New SolidBrush(mIndicators(i).HighlightColor)
+                            gr.FillRectangle(OTBrush, x1, y + CInt((Height - 2) / 2), Width, CInt((Height - 2) / 2))
+                        End Using
                     End If
                 End If
 
@@ -192,7 +198,9 @@ Partial Public Class RosterStrip
                     Width = GetTimeX(ValueEnd) - x1 - 1
 
                     ' Holidays fill the upper half, above the overtime band.
-                    gr.FillRectangle(New SolidBrush(Color.Maroon), x1, y + 2, Width - 1, CInt((Height - 4) / 2))
+                    Using PHBrush As New SolidBrush(Color.Maroon)
+                        gr.FillRectangle(PHBrush, x1, y + 2, Width - 1, CInt((Height - 4) / 2))
+                    End Using
 
                     PartDayPHPresent = True
                 End If
