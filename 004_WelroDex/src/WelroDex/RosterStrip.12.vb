@@ -44,6 +44,14 @@ Partial Public Class RosterStrip
             If tstbSearch.Text = "" Then
                 If VisibleRolesAndDepartments.Contains(mnuRightClick.Items(YIndx).Text) Then
                     mnuRightClick.Items(YIndx).Visible = True
+                    If TypeOf mnuRightClick.Items(YIndx) Is ToolStripMenuItem Then
+                        DeptUserWasAssignedTo = CType(mnuRightClick.Items(YIndx), ToolStripMenuItem)
+                        For ZIndx = 0 To DeptUserWasAssignedTo.DropDownItems.Count - 1
+                            If VisibleRolesAndDepartments.Contains(DeptUserWasAssignedTo.DropDownItems(ZIndx).Text) Then
+                                DeptUserWasAssignedTo.DropDownItems(ZIndx).Visible = True
+                            End If
+                        Next
+                    End If
                 End If
                 ShowAllOptions = True
             Else
@@ -75,6 +83,9 @@ Partial Public Class RosterStrip
                                                 VisibleRolesAndDepartments.Add(DeptUserWasAssignedTo.DropDownItems(ZIndx).Text)
                                             End If
                                         Else
+                                            If DeptUserWasAssignedTo.DropDownItems(ZIndx).Available AndAlso VisibleRolesAndDepartments.Contains(DeptUserWasAssignedTo.DropDownItems(ZIndx).Text) = False Then
+                                                VisibleRolesAndDepartments.Add(DeptUserWasAssignedTo.DropDownItems(ZIndx).Text)
+                                            End If
                                             DeptUserWasAssignedTo.DropDownItems(ZIndx).Visible = False
                                         End If
                                     Next
