@@ -90,6 +90,7 @@ Partial Public Class RosterStrip : Inherits UserControl
 		If EndTime <= StartTime Then Exit Sub
 
 		NewSplit.Span = New clPeriod(StartTime, EndTime)
+		If NewSplit.Span.Minutes < Math.Min(mInit.EndMinute, mInit.LastIndex) Then Exit Sub
 
 		' The button-down state with SPLIT_SIZING lets the drag that follows resize the new split.
 		mAction.State = ActionState.ButtonState.BUTTON_DOWN
