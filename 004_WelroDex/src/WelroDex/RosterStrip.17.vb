@@ -39,7 +39,7 @@ Partial Public Class RosterStrip
 
         ' Only the first record's end type sets SplitEndType. A value matching none of the cases
         ' leaves it unchanged.
-        SplitType = SpitArray(4)
+        SplitType = If(IsNumeric(SpitArray(4)), CType(CInt(SpitArray(4)), enmSplitEnds).ToString, SpitArray(4))
         Select Case SplitType
             Case enmSplitEnds.NORMAL.ToString
                 SplitEndType = enmSplitEnds.NORMAL
@@ -97,7 +97,7 @@ Partial Public Class RosterStrip
 
                         ' A paste lying wholly inside an existing split stops the scan for this
                         ' record.
-                        If PasteStart >= tSplit.Span.StartTime And PasteEnd <= tSplit.Span.EndTime Then
+                        If tSplit.Span IsNot Nothing AndAlso PasteStart >= tSplit.Span.StartTime AndAlso PasteEnd <= tSplit.Span.EndTime Then
                             Exit For
                         End If
 
@@ -110,6 +110,7 @@ Partial Public Class RosterStrip
                                         PasteEnd = tSplit.Span.StartTime
                                         AddSplit(mDayPHParts, New clPeriod(PasteStart, PasteEnd), TempRoleName, "", _
                                                  SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
+                                        Exit For
                                     Else
                                         ' The paste covers this split entirely and is added as two
                                         ' pieces around it. For example, a paste from 10 to 20
@@ -120,8 +121,9 @@ Partial Public Class RosterStrip
                                                  SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
                                         AddSplit(mDayPHParts, New clPeriod(TempEnd, PasteEnd), TempRoleName, "", _
                                                  SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
+                                        Exit For
                                     End If
-                                Else
+                                ElseIf j = EndSplit Then
                                     AddSplit(mDayPHParts, New clPeriod(PasteStart, PasteEnd), TempRoleName, "", _
                                              SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
                                 End If
@@ -129,13 +131,18 @@ Partial Public Class RosterStrip
                                 If PasteStart < tSplit.Span.EndTime Then
                                     PasteStart = tSplit.Span.EndTime
                                 End If
-                                AddSplit(mDayPHParts, New clPeriod(PasteStart, PasteEnd), TempRoleName, "", _
-                                         SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
+                                If j = EndSplit Then
+                                    AddSplit(mDayPHParts, New clPeriod(PasteStart, PasteEnd), TempRoleName, "", _
+                                             SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
+                                End If
                             Else
                                 PasteEnd = tSplit.Span.StartTime
                                 AddSplit(mDayPHParts, New clPeriod(PasteStart, PasteEnd), TempRoleName, "", _
                                          SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
                             End If
+                        ElseIf j = EndSplit Then
+                            AddSplit(mDayPHParts, New clPeriod(PasteStart, PasteEnd), TempRoleName, "", _
+                                     SpitArray(i + 2), True, CType(SpitArray(i + 4), enmSplitEnds), False, False, "")
                         End If
                     Next
                 End If
