@@ -222,6 +222,7 @@ Partial Public Class RosterStrip
 
         ' On cancel the splits stay untouched and the minutes are not saved as the next default.
         If dlg.RetCancelled = True Then
+            dlg.Dispose()
             Exit Sub
         End If
 
@@ -257,6 +258,7 @@ Partial Public Class RosterStrip
 
         ' save the number of minutes entered so it will be the default next time
         nNumToInsert = dlg.RetMinutes
+        dlg.Dispose()
         If mcbSaveLastInsertIntoMinutes IsNot Nothing Then mcbSaveLastInsertIntoMinutes.Invoke(nNumToInsert)
         ' After the repaint, SelectionChanged is raised before BackupRosterStrip, the same order
         ' every handler here uses.
