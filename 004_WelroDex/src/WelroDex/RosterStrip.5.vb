@@ -37,10 +37,13 @@ Partial Public Class RosterStrip
 
 			Else
 
+				'28/07/12: Clear down all previous entries so there isnt any mixing and matching
+				msDeptList.Clear()
+
 				'28/07/12: Now add each of the Rostered User Depts which are allowed to be rostered and shown on the RosterStrip
 				For iForEach1 = 0 To Depts.Length - 1
-					' Names already held are not added again, so the list grows across calls
-					' without duplicates.
+					' Names already held are not added again, so the list holds only this call's
+					' departments without duplicates.
 					If msDeptList.Contains(Depts(iForEach1)) = False Then
 						msDeptList.Add(Depts(iForEach1))
 					End If
