@@ -37,9 +37,13 @@ Namespace WelroDex
                         If modRebrand.ENABLE_REBRAND AndAlso UseRebrandDarkMode() Then
                             cUseColor = modNewLookColours.ALT_ROW
                         End If
-                        gr.FillRectangle(New SolidBrush(cUseColor), x, y, lWidth, Me.Height)
+                        Using br As New SolidBrush(cUseColor)
+                            gr.FillRectangle(br, x, y, lWidth, Me.Height)
+                        End Using
                     ElseIf modRebrand.ENABLE_REBRAND AndAlso _comodFiles.LocOpts.Roster.DarkMode Then
-                        gr.FillRectangle(New SolidBrush(modNewLookColours.REBRAND_BG), x, y, lWidth, Me.Height)
+                        Using br As New SolidBrush(modNewLookColours.REBRAND_BG)
+                            gr.FillRectangle(br, x, y, lWidth, Me.Height)
+                        End Using
                     Else
                         gr.FillRectangle(Brushes.White, x, y, lWidth, Me.Height)
                     End If
@@ -49,16 +53,22 @@ Namespace WelroDex
             Else
                 If AppSettings.ControlHelpers.CaptureInProgress Then
                     If mbIsAltRow Then
-                        gr.FillRectangle(New SolidBrush(modNewLookColours.ALT_ROW), x, y, lWidth, Me.Height)
+                        Using br As New SolidBrush(modNewLookColours.ALT_ROW)
+                            gr.FillRectangle(br, x, y, lWidth, Me.Height)
+                        End Using
                     ElseIf modRebrand.ENABLE_REBRAND AndAlso _comodFiles.LocOpts.Roster.DarkMode Then
-                        gr.FillRectangle(New SolidBrush(modNewLookColours.REBRAND_BG), x, y, lWidth, Me.Height)
+                        Using br As New SolidBrush(modNewLookColours.REBRAND_BG)
+                            gr.FillRectangle(br, x, y, lWidth, Me.Height)
+                        End Using
                     Else
                         gr.FillRectangle(Brushes.White, x, y, lWidth, Me.Height)
                     End If
                 Else
                     ' A disabled strip outside capture takes the parent's back colour, so Parent
                     ' must be set.
-                    gr.FillRectangle(New SolidBrush(Me.Parent.BackColor), x, y, lWidth, Me.Height)
+                    Using br As New SolidBrush(Me.Parent.BackColor)
+                        gr.FillRectangle(br, x, y, lWidth, Me.Height)
+                    End Using
                 End If
             End If
 
@@ -66,6 +76,7 @@ Namespace WelroDex
             ' overrides both.
             DarkLine = If(AppSettings.ControlHelpers.CaptureInProgress, New Pen(Color.FromArgb(255, 232, 232, 232)), Pens.Black)
             If modRebrand.ENABLE_REBRAND AndAlso UseRebrandDarkMode() Then
+                If DarkLine IsNot Pens.Black Then DarkLine.Dispose()
                 DarkLine = New Pen(modNewLookColours.REBRAND_FG)
             End If
 
@@ -123,6 +134,8 @@ Namespace WelroDex
                 End If
             End If
 
+            If DarkLine IsNot Pens.Black Then DarkLine.Dispose()
+
         End Sub
 #End Region
 
@@ -151,7 +164,7 @@ Namespace WelroDex
             ' the index into mbDeptVisible, and that index is what is returned.
             For i = 0 To mnuRightClick.Items.Count - 1
                 If TypeOf mnuRightClick.Items.Item(i) Is ToolStripMenuItem Then
-                    If mnuRightClick.Items(i).Name.Substring(0, 1) = Chr(10) AndAlso mnuRightClick.Items(i).Name <> "" Then
+                    If mnuRightClick.Items(i).Name <> "" AndAlso mnuRightClick.Items(i).Name.Substring(0, 1) = Chr(10) Then
                         If mbDeptVisible(CInt(mnuRightClick.Items(i).Tag)) Then
                             Return CInt(CType(Me.mnuRightClick.Items(i), ToolStripMenuItem).Tag)
                         End If
