@@ -29,6 +29,7 @@ Partial Public Class RosterStrip
 
         ' Screen captures use a smaller 7pt font instead of the 8pt default.
         If AppSettings.ControlHelpers.CaptureInProgress Then
+            fnt.Dispose()
             fnt = New Font(Me.Font.FontFamily, 7, FontStyle.Bold)
             AppSettings.ControlHelpers.EnsureMontserratFont(fnt)
         End If
@@ -94,8 +95,9 @@ Partial Public Class RosterStrip
                             ElseIf cl.Department = ClockTimesDeptFilter Then
                                 If sLastDept = cl.Department Then
                                     sDept = ""
+                                Else
+                                    sDept = GetResourceString(4832) & cl.Department
                                 End If
-                                sDept = GetResourceString(4832) & cl.Department
                                 sLastDept = cl.Department
                             Else
                                 ' A mark from a department other than the filter gets no text at
@@ -119,6 +121,7 @@ Partial Public Class RosterStrip
                 Else
                     gr.DrawString(sClockTimeString & sDept, fnt, bshClockTimeOut, x + cl.Offset, y, fmt)
                 End If
+                fmt.Dispose()
             End If
 
             ' A modified mark is always drawn in blue, whatever its direction.
@@ -172,6 +175,13 @@ Partial Public Class RosterStrip
 
             cl = Nothing
         Next
+
+        pnModified.Dispose()
+        pnClockIn.Dispose()
+        pnClockOut.Dispose()
+        bshClockTime.Dispose()
+        bshClockTimeOut.Dispose()
+        fnt.Dispose()
     End Sub
 
     ''' <summary>
