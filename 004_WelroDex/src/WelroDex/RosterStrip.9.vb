@@ -131,8 +131,11 @@ Partial Public Class RosterStrip
         If _comodFiles.GlobalSettings.Roster.UseGradient AndAlso Not ControlHelpers.CaptureInProgress Then
             gr.FillRectangle(lrBrush, x + border.Left, y + 1, border.Width, Me.Height - 2)
         Else
-            gr.FillRectangle(New SolidBrush(BColA), x + border.Left, y + If(NoTopBorder, 0, 1), border.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2))
+            Using lcFill As New SolidBrush(BColA)
+                gr.FillRectangle(lcFill, x + border.Left, y + If(NoTopBorder, 0, 1), border.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2))
+            End Using
         End If
+        lrBrush.Dispose()
 
         RectA = New Rectangle(x + border.Left, y, GetBoundaryWidth(border) - 1, GetControlHeight(Me) - If(ControlHelpers.CaptureInProgress, 2, 3))
 
@@ -151,6 +154,9 @@ Partial Public Class RosterStrip
         End If
 
         DrawRectangleOutline(gr, PenA, RectA)
+        If ControlHelpers.CaptureInProgress Then
+            PenA.Dispose()
+        End If
 
         f = New StringFormat()
         ' Captures left-align text, while on screen it is centred.
@@ -314,6 +320,7 @@ Partial Public Class RosterStrip
 
         ' Works on a copy so the Montserrat switch and the 7-point swap never change Me.Font.
         d = CType(CloneFont(Me.Font), Font)
+        Dim lcTextBrush As New SolidBrush(Text)
         If ControlHelpers.CaptureInProgress Then
             ControlHelpers.EnsureMontserratFont(d)
         End If
@@ -329,13 +336,15 @@ Partial Public Class RosterStrip
             End If
 
             If ForceSmallFont OrElse lcLineSize.Width > r.Width Then
-                d = New Font(d.FontFamily, 7)
+                Using lcClone As Font = d
+                    d = New Font(lcClone.FontFamily, 7)
+                End Using
 
                 If Not NoText Then
-                    gr.DrawString(s1, d, New SolidBrush(Text), ToRectangleF(r), f)
+                    gr.DrawString(s1, d, lcTextBrush, ToRectangleF(r), f)
                 End If
             ElseIf Not NoText Then
-                DrawTextInRectangle(gr, s1, d, New SolidBrush(Text), ToRectangleF(r), f)
+                DrawTextInRectangle(gr, s1, d, lcTextBrush, ToRectangleF(r), f)
             End If
         Else
             lcMaxSize = New SizeF(10000, r.Height)
@@ -348,7 +357,9 @@ Partial Public Class RosterStrip
             ' If s1 and s2 do not fit on one line, they are drawn in 7 point as two stacked
             ' half-height lines.
             If ForceSmallFont OrElse lcLineSize.Width > r.Width Then
-                d = New Font(CType(GetFontFamily(d), FontFamily), 7)
+                Using lcClone As Font = d
+                    d = New Font(CType(GetFontFamily(lcClone), FontFamily), 7)
+                End Using
 
                 ' Base offset -3, plus 1 each for capture, NoTopBorder and NoBottomBorder. For
                 ' example, at height 41 with no flags, each half is (41-3)/2 = 19 high: line one
@@ -367,18 +378,22 @@ Partial Public Class RosterStrip
                 r = New Rectangle(r.Left, y + If(NoTopBorder, 0, 1), r.Width, CInt(RoundValue((GetControlHeight(Me) + lcOffset) / 2)))
 
                 If Not NoText Then
-                    gr.DrawString(s1, d, New SolidBrush(Text), ToRectangleF(r), f)
+                    gr.DrawString(s1, d, lcTextBrush, ToRectangleF(r), f)
                 End If
 
                 r = New Rectangle(r.Left, CInt(RoundValue(y + (Me.Height + lcOffset) / 2)), r.Width, CInt(RoundValue((GetControlHeight(Me) + lcOffset) / 2)))
 
                 If Not NoText Then
-                    gr.DrawString(s2, d, New SolidBrush(Text), ToRectangleF(r), f)
+                    gr.DrawString(s2, d, lcTextBrush, ToRectangleF(r), f)
                 End If
             ElseIf Not NoText Then
-                gr.DrawString(lcText, d, New SolidBrush(Text), r, f)
+                gr.DrawString(lcText, d, lcTextBrush, r, f)
             End If
         End If
+
+        lcTextBrush.Dispose()
+        d.Dispose()
+        f.Dispose()
     End Sub
 #End Region
 
