@@ -27,7 +27,7 @@ Namespace WelroDex
 
 				' Manual mobile clocks have no location to open, so they are skipped.
 				If mClockMarks(iMobileClock).IsMobileManual Then Return
-				StartProcess(ConcatFourStrings(StringTable.StringTable.GetMessageText(303350), CStr(mClockMarks(iMobileClock).GPSx), GetResourceString(21468), FloatToString(mClockMarks(iMobileClock).GPSy)))
+				StartProcess(ConcatFourStrings(StringTable.StringTable.GetMessageText(303350), FloatToString(mClockMarks(iMobileClock).GPSx), GetResourceString(21468), FloatToString(mClockMarks(iMobileClock).GPSy)))
 				Return
 			End If
 
