@@ -31,6 +31,12 @@ Partial Public Class RosterStripAPIv1_0
         For I = FIRST_ROLE_MENU_INDEX To mnuRightClick.Items.Count - 1
             If tstbSearch.Text = "" Then
                 If VisibleRolesAndDepartments.Contains(mnuRightClick.Items(I).Text) Then mnuRightClick.Items(I).Visible = True
+                If TypeOf mnuRightClick.Items(I) Is ToolStripMenuItem Then
+                    Role = CType(mnuRightClick.Items(I), ToolStripMenuItem)
+                    For II = 0 To Role.DropDownItems.Count - 1
+                        If VisibleRolesAndDepartments.Contains(Role.DropDownItems(II).Text) Then Role.DropDownItems(II).Visible = True
+                    Next
+                End If
                 Found = True
             ElseIf mnuRightClick.Items(I).Visible OrElse VisibleRolesAndDepartments.Contains(mnuRightClick.Items(I).Text) Then
                 ' Remember the role before it may be hidden, so clearing the box can show it
@@ -52,6 +58,7 @@ Partial Public Class RosterStripAPIv1_0
                                         Role.DropDownItems(II).Visible = True
                                         If Not VisibleRolesAndDepartments.Contains(Role.DropDownItems(II).Text) Then VisibleRolesAndDepartments.Add(Role.DropDownItems(II).Text)
                                     Else
+                                        If Role.DropDownItems(II).Available AndAlso Not VisibleRolesAndDepartments.Contains(Role.DropDownItems(II).Text) Then VisibleRolesAndDepartments.Add(Role.DropDownItems(II).Text)
                                         Role.DropDownItems(II).Visible = False
                                     End If
                                 Next
