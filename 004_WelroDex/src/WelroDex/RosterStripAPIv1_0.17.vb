@@ -35,6 +35,7 @@ Namespace WelroDex
             Dim oExisting As SolriNia.Core.Split
             Dim xSecond As SolriNia.Core.Split
             Dim bEmpty As Boolean
+            Dim bAnyValid As Boolean
             Dim tStart As clTime, tEnd As clTime
             Dim sRole As String
             Dim iRoleIndex As Integer
@@ -47,11 +48,20 @@ Namespace WelroDex
                 Exit Sub
             End If
 
+            ' Text in which no record has numeric start and end times also exits before the clear.
+            bAnyValid = False
+            For j = 0 To sClip.Length - 5 Step 5
+                If IsNumeric(sClip(j)) AndAlso IsNumeric(sClip(j + 1)) Then bAnyValid = True
+            Next
+            If Not bAnyValid Then
+                Exit Sub
+            End If
+
             ClearInternal(False, mDayPHParts, True, False)
 
-            ' The fifth field of the first record sets SplitEndType. A value matching none of
-            ' these names leaves SplitEndType unchanged.
-            sType = sClip(4)
+            ' The fifth field of the first record sets SplitEndType; the copy writes the number, read
+            ' here as its name. A value matching none of these names leaves SplitEndType unchanged.
+            sType = If(IsNumeric(sClip(4)), CType(CInt(sClip(4)), modEnums.enmSplitEnds).ToString, sClip(4))
             Select Case sType
                 Case modEnums.enmSplitEnds.NORMAL.ToString
                     SplitEndType = modEnums.enmSplitEnds.NORMAL
@@ -124,12 +134,13 @@ Namespace WelroDex
                                     AddSplit(mDayPHParts, x, "", True, False, "")
                                 ElseIf x.StartTime < oExisting.EndTime Then
                                     x.StartTime = oExisting.EndTime
-                                    AddSplit(mDayPHParts, x, "", True, False, "")
+                                    If i = ShiftRef.Splits.Count - 1 Then AddSplit(mDayPHParts, x, "", True, False, "")
                                 Else
-                                    AddSplit(mDayPHParts, x, "", True, False, "")
+                                    If i = ShiftRef.Splits.Count - 1 Then AddSplit(mDayPHParts, x, "", True, False, "")
                                 End If
                             ElseIf x.EndTime <= oExisting.StartTime Then
                                 AddSplit(mDayPHParts, x, "", True, False, "")
+                                Exit For
                             ElseIf x.EndTime > oExisting.EndTime Then
                                 ' A copy is made because x is changed next; the copy keeps the
                                 ' original start for the earlier piece.
@@ -138,9 +149,11 @@ Namespace WelroDex
                                 x.StartTime = oExisting.EndTime
                                 AddSplit(mDayPHParts, x, "", True, False, "")
                                 AddSplit(mDayPHParts, xSecond, "", True, False, "")
+                                Exit For
                             Else
                                 x.EndTime = oExisting.StartTime
                                 AddSplit(mDayPHParts, x, "", True, False, "")
+                                Exit For
                             End If
                         Next
                     End If
