@@ -185,7 +185,6 @@ Partial Public Class RosterStripAPIv1_0
             ' Splits that are already locked are skipped, so calling this again adds no duplicate
             ' locks. Existing locks are kept, not cleared.
             If Not IsLocked(ShiftRef.Splits(iCount)) Then
-                PersistRoleOnDeptSelect = False
                 sDeptName = Me.GetDeptName(Me.DeptIndex(iCount))
                 ' Access is open when departments are unrestricted, when the user is a system
                 ' engineer, or when the user's accessible list is empty. Otherwise the department
