@@ -200,6 +200,7 @@ Partial Public Class RosterStripAPIv1_0
         ' A Nothing department array leaves lists, colours and menu unchanged.
         If Not Depts Is Nothing Then
             Dim d As Integer
+            msDeptList.Clear()
             For d = 0 To Depts.Length - 1
                 msDeptList.Add(Depts(d))
             Next
