@@ -26,6 +26,7 @@ Namespace WelroDex
             ' With Nothing, the department lists, colours and menu keep their previous contents.
             If Depts Is Nothing = True Then Exit Sub
 
+            msDeptList.Clear()
             For i = 0 To Depts.Length - 1
                 msDeptList.Add(Depts(i))
             Next
