@@ -166,7 +166,9 @@ Partial Public Class RosterStripAPIv1_0
       ' Background of the strip
       '
       If Not Me.Enabled Then
-         gr.FillRectangle(New SolidBrush(Me.Parent.BackColor), x, y, BarWidth, Me.Height)
+         Using brBack As New SolidBrush(Me.Parent.BackColor)
+            gr.FillRectangle(brBack, x, y, BarWidth, Me.Height)
+         End Using
       ElseIf AppSettings.ControlHelpers.CaptureInProgress Then
          ' Alternate-row shading and the dark-mode background apply only while a capture is in
          ' progress.
@@ -175,9 +177,13 @@ Partial Public Class RosterStripAPIv1_0
             If ENABLE_REBRAND AndAlso IsRebrandDarkMode() Then
                altShadeLeft = modNewLookColours.ALT_ROW
             End If
-            gr.FillRectangle(New SolidBrush(altShadeLeft), x, y, BarWidth, Me.Height)
+            Using brAlt As New SolidBrush(altShadeLeft)
+               gr.FillRectangle(brAlt, x, y, BarWidth, Me.Height)
+            End Using
          ElseIf ENABLE_REBRAND AndAlso IsRebrandDarkMode() Then
-            gr.FillRectangle(New SolidBrush(modNewLookColours.REBRAND_BG), x, y, BarWidth, Me.Height)
+            Using brDark As New SolidBrush(modNewLookColours.REBRAND_BG)
+               gr.FillRectangle(brDark, x, y, BarWidth, Me.Height)
+            End Using
          Else
             gr.FillRectangle(Brushes.White, x, y, BarWidth, Me.Height)
          End If
@@ -189,6 +195,7 @@ Partial Public Class RosterStripAPIv1_0
       penLine = If(AppSettings.ControlHelpers.CaptureInProgress, New Pen(Color.FromArgb(255, &HF2, &HF2, &HF2)), Pens.Black)
 
       If ENABLE_REBRAND AndAlso IsRebrandDarkMode() Then
+         If penLine IsNot Pens.Black Then penLine.Dispose()
          penLine = New Pen(GetRebrandForeColor())
       End If
 
@@ -284,6 +291,12 @@ Partial Public Class RosterStripAPIv1_0
                End If
             End If
          Next
+
+         penModified.Dispose()
+         penClockIn.Dispose()
+         penClockOut.Dispose()
+         brushClockIn.Dispose()
+         brushClockOut.Dispose()
       End If
 
       If mbIsLastRow Then
@@ -291,6 +304,8 @@ Partial Public Class RosterStripAPIv1_0
             gr.DrawLine(penLine, x, y + Me.Height - 1, x + BarWidth, y + Me.Height - 1)
          End If
       End If
+
+      If penLine IsNot Pens.Black Then penLine.Dispose()
 
    End Sub
    Private Sub RosterStrip_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs)
