@@ -33,7 +33,8 @@ Partial Public Class RosterStripAPIv1_0
         Dim toDraw As String
         Dim ShowDept As Boolean
         Dim parentrect As Rectangle
-        Dim drawfont As Font
+        Dim drawfont, clonefont, basefont As Font
+        Dim textbrush As SolidBrush
         Dim ThisEndType As enmSplitEnds
         Dim ThisEndShiftType As SolriNia.Core.ShiftEndType
         Dim NextIndex, NextRequiredIndex As Integer
@@ -89,8 +90,11 @@ Partial Public Class RosterStripAPIv1_0
         If _comodFiles.GlobalSettings.Roster.UseGradient AndAlso Not ControlHelpers.CaptureInProgress Then
             gr.FillRectangle(linfill, x + pillarbo.Left, y + 1, pillarbo.Width, Me.Height - 2)
         Else
-            gr.FillRectangle(New SolidBrush(pillarfill), x + pillarbo.Left, y + If(Not NoTopBorder, 1, 0), pillarbo.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2))
+            Using fillbrush As New SolidBrush(pillarfill)
+                gr.FillRectangle(fillbrush, x + pillarbo.Left, y + If(Not NoTopBorder, 1, 0), pillarbo.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2))
+            End Using
         End If
+        linfill.Dispose()
 
         ' During capture the border rectangle covers the full split. Otherwise it is inset by 1 px
         ' at the top and right and is 3 px shorter. With Height 20 that gives a height of 17.
@@ -110,6 +114,7 @@ Partial Public Class RosterStripAPIv1_0
             If Not NoTopBorder Then gr.DrawLine(penborders, New Point(fillrect.Left, fillrect.Top), New Point(fillrect.Right, fillrect.Top))
             If Not NoBottomBorder Then gr.DrawLine(penborders, New Point(fillrect.Left, fillrect.Bottom), New Point(fillrect.Right, fillrect.Bottom))
         End If
+        If penborders IsNot Pens.Black Then penborders.Dispose()
 
         formatText = New StringFormat()
         ' Capture output is left-aligned. On screen the label is centred.
@@ -155,7 +160,7 @@ Partial Public Class RosterStripAPIv1_0
                     ' The combined wording on the first split is replaced below whenever another
                     ' wording applies. The split whose index equals GetNextValidSplitIndex() gets
                     ' the until-required wording.
-                    If Split = 0 Then toDraw = CStr(GetResourceString(302950)) & thisspan.StartTime.ToString(True, False)
+                    If Split = 0 Then toDraw = CStr(GetResourceString(302950)) & thisspan.EndTime.ToString(True, False)
                     If ShiftRef.Splits.Count > 1 Then
                         NextIndex = GetNextValidSplitIndex()
                         If NextIndex = 0 AndAlso Split = 0 Then
@@ -246,7 +251,10 @@ Partial Public Class RosterStripAPIv1_0
 
         ' Works on a clone so the size changes below never alter Me.Font.
         drawfont = CType(Me.Font.Clone(), Font)
+        clonefont = drawfont
         If ControlHelpers.CaptureInProgress Then ControlHelpers.EnsureMontserratFont(drawfont)
+        basefont = drawfont
+        textbrush = New SolidBrush(pillarnorm)
 
         If texToDraw = "" Then
             ' The 10000 layout width stops wrapping, so the measured width is the true single-line
@@ -258,7 +266,7 @@ Partial Public Class RosterStripAPIv1_0
                 rectend = gr.MeasureString(toDraw, drawfont, size)
                 If rectend.Width > parentrect.Width Then drawfont = New Font(drawfont.FontFamily, 7)
             End If
-            If Not NoText Then gr.DrawString(toDraw, drawfont, New SolidBrush(pillarnorm), parentrect, formatText)
+            If Not NoText Then gr.DrawString(toDraw, drawfont, textbrush, parentrect, formatText)
         Else
             layoutsize = New SizeF(10000, parentrect.Height)
             moar = toDraw & CStr(GetResourceString(4832)) & texToDraw
@@ -277,14 +285,18 @@ Partial Public Class RosterStripAPIv1_0
                 ' nearest even integer. For Height 24 and RectAdjust -3, 10.5 becomes 10. With
                 ' both borders off, RectAdjust is -1, so 11.5 becomes 12.
                 parentrect = New Rectangle(parentrect.Left, y + If(Not NoTopBorder, 1, 0), parentrect.Width, CInt((Me.Height + RectAdjust) / 2))
-                If Not NoText Then gr.DrawString(toDraw, drawfont, New SolidBrush(pillarnorm), parentrect, formatText)
+                If Not NoText Then gr.DrawString(toDraw, drawfont, textbrush, parentrect, formatText)
 
                 parentrect = New Rectangle(parentrect.Left, CInt(y + (Me.Height + RectAdjust) / 2), parentrect.Width, CInt((Me.Height + RectAdjust) / 2))
-                If Not NoText Then gr.DrawString(texToDraw, drawfont, New SolidBrush(pillarnorm), parentrect, formatText)
+                If Not NoText Then gr.DrawString(texToDraw, drawfont, textbrush, parentrect, formatText)
             ElseIf Not NoText Then
-                gr.DrawString(moar, drawfont, New SolidBrush(pillarnorm), parentrect, formatText)
+                gr.DrawString(moar, drawfont, textbrush, parentrect, formatText)
             End If
         End If
+
+        textbrush.Dispose()
+        If drawfont IsNot basefont Then drawfont.Dispose()
+        clonefont.Dispose()
 
         pillarbo = Nothing
 
