@@ -101,9 +101,12 @@ Namespace WelroDex
                 Else
                     ' For Height 30 with both borders, the fill starts at y and is 27 high. With
                     ' NoTopBorder it starts at y - 1 and is 29 high.
-                    gr.FillRectangle(New SolidBrush(fillColour), x + CurrentBounds.Left, y + If(NoTopBorder, 0, 1) - 1, CurrentBounds.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2) - 1)
+                    Using fillBrush As New SolidBrush(fillColour)
+                        gr.FillRectangle(fillBrush, x + CurrentBounds.Left, y + If(NoTopBorder, 0, 1) - 1, CurrentBounds.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2) - 1)
+                    End Using
                 End If
             End If
+            gradientBrush.Dispose()
 
             ' GDI+ DrawRectangle covers Width + 1 pixels, so the width is reduced by one to stay
             ' inside the block.
@@ -120,6 +123,7 @@ Namespace WelroDex
                            If(IsRebrandDarkModeEnabled(), New Pen(GetBrandForeColour()), New Pen(Color.FromArgb(255, 242, 242, 242))),
                            Pens.Black)
             gr.DrawRectangle(borderPen, R)
+            If AppSettings.ControlHelpers.CaptureInProgress Then borderPen.Dispose()
 
             fmt = New StringFormat()
             ' During capture the text is left-aligned. Otherwise it is centred.
@@ -167,7 +171,7 @@ Namespace WelroDex
 
                     Case ShiftEndType.FROM_OPEN_UNTIL_REQUIRED
                         If Split = 0 Then
-                            TimeTxt = CStr(LookupResourceObject(302950)) & span.StartTime.ToString(True, False)
+                            TimeTxt = CStr(LookupResourceObject(302950)) & span.EndTime.ToString(True, False)
                         End If
                         ' With more than one split, the split whose index equals the next valid
                         ' split gets the start time plus the suffix, and other splits keep earlier
@@ -283,6 +287,7 @@ Namespace WelroDex
             ' This works on a copy, so resizing the font or calling EnsureMontserratFont never
             ' changes Me.Font.
             fnt = CType(Me.Font.Clone(), Font)
+            Dim textBrush As New SolidBrush(textColour)
             If AppSettings.ControlHelpers.CaptureInProgress Then
                 AppSettings.ControlHelpers.EnsureMontserratFont(fnt)
             End If
@@ -308,21 +313,25 @@ Namespace WelroDex
                         ' NoText suppresses only the drawing. Fonts and rectangles are still
                         ' worked out.
                         If Not NoText Then
-                            gr.DrawString(TimeTxt, fnt, New SolidBrush(textColour), textRect, fmt)
+                            gr.DrawString(TimeTxt, fnt, textBrush, textRect, fmt)
                         End If
                     Else
                         ' Text that is too wide falls back to 7 pt. It is still drawn and may be
                         ' clipped.
-                        fnt = New Font(fnt.FontFamily, 7.0F)
+                        Dim smallFnt As New Font(fnt.FontFamily, 7.0F)
+                        fnt.Dispose()
+                        fnt = smallFnt
                         If Not NoText Then
-                            gr.DrawString(TimeTxt, fnt, New SolidBrush(textColour), textRect, fmt)
+                            gr.DrawString(TimeTxt, fnt, textBrush, textRect, fmt)
                         End If
                     End If
                 Else
                     sz = New SizeF(10000.0F, textRect.Height)
                     fullTxt = TimeTxt & CStr(LookupResourceObject(4832)) & Txt
                     If ForceSmallFont OrElse gr.MeasureString(fullTxt, fnt, sz).Width > textRect.Width Then
-                        fnt = New Font(fnt.FontFamily, 7.0F)
+                        Dim smallFnt As New Font(fnt.FontFamily, 7.0F)
+                        fnt.Dispose()
+                        fnt = smallFnt
                         ' Base adjustment -3, plus 1 for each of capture, no top border and no
                         ' bottom border. For Height 30 with no flags, (30 - 3) / 2 = 13.5, which
                         ' CInt rounds to 14, so each half is 14 high.
@@ -339,23 +348,26 @@ Namespace WelroDex
 
                         textRect = New Rectangle(textRect.Left, y + If(NoTopBorder, 0, 1), textRect.Width, CInt((Me.Height + lineAdj) / 2))
                         If Not NoText Then
-                            gr.DrawString(TimeTxt, fnt, New SolidBrush(textColour), textRect, fmt)
+                            gr.DrawString(TimeTxt, fnt, textBrush, textRect, fmt)
                         End If
 
                         ' The second line starts halfway down the control, measured from y rather
                         ' than from the first line's top.
                         textRect = New Rectangle(textRect.Left, CInt(y + (Me.Height + lineAdj) / 2), textRect.Width, CInt((Me.Height + lineAdj) / 2))
                         If Not NoText Then
-                            gr.DrawString(Txt, fnt, New SolidBrush(textColour), textRect, fmt)
+                            gr.DrawString(Txt, fnt, textBrush, textRect, fmt)
                         End If
                     Else
                         If Not NoText Then
-                            gr.DrawString(fullTxt, fnt, New SolidBrush(textColour), textRect, fmt)
+                            gr.DrawString(fullTxt, fnt, textBrush, textRect, fmt)
                         End If
                     End If
                 End If
             End If
 
+            textBrush.Dispose()
+            fnt.Dispose()
+            fmt.Dispose()
             CurrentBounds = Nothing
 
         End Sub
