@@ -64,7 +64,9 @@ Partial Public Class RosterStripAPIv2_0
         BackColour = SystemColors.InactiveCaption
 
         With gr
-            .FillRectangle(New SolidBrush(BackColour), x + Bounds.Left, y + If(NoTopBorder, 0, 1), Bounds.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2))
+            Using BackBrush As New SolidBrush(BackColour)
+                .FillRectangle(BackBrush, x + Bounds.Left, y + If(NoTopBorder, 0, 1), Bounds.Width, Me.Height - If(NoBottomBorder OrElse NoTopBorder, 0, 2))
+            End Using
         End With
 
         ' During capture the frame has no inset and fills the whole block. Otherwise the width is
@@ -93,6 +95,10 @@ Partial Public Class RosterStripAPIv2_0
             End If
         Else
             gr.DrawRectangle(FramePen, ARect)
+        End If
+
+        If FramePen IsNot Pens.Black Then
+            FramePen.Dispose()
         End If
 
         Bounds = Nothing
@@ -149,7 +155,9 @@ Partial Public Class RosterStripAPIv2_0
                     If Width > 0 Then
                         ' Overtime fills the lower half. With a Height of 24 it starts at y + 11
                         ' and is 11 pixels high.
-                        gr.FillRectangle(New SolidBrush(mIndicators(I).Tint), XOTStart, y + (CInt((Height - 2) / 2)), Width, CInt((Me.Height - 2) / 2))
+                        Using OTBrush As New SolidBrush(mIndicators(I).Tint)
+                            gr.FillRectangle(OTBrush, XOTStart, y + (CInt((Height - 2) / 2)), Width, CInt((Me.Height - 2) / 2))
+                        End Using
                     End If
 
                 End If
@@ -216,7 +224,9 @@ Partial Public Class RosterStripAPIv2_0
 
             ' Public holidays fill the upper band. With a Height of 24 it starts at y + 2 and is
             ' 10 pixels high.
-            gr.FillRectangle(New SolidBrush(Color.Maroon), XStart, y + 2, XEnd - XStart - 1, CInt((Me.Height - 4) / 2))
+            Using PHBrush As New SolidBrush(Color.Maroon)
+                gr.FillRectangle(PHBrush, XStart, y + 2, XEnd - XStart - 1, CInt((Me.Height - 4) / 2))
+            End Using
             DrawPartDayPHSplitIndicators = True
 
         Next
