@@ -12,6 +12,7 @@ Partial Public Class RosterStripAPIv2_0
 
 
     Private Sub tstbSearch_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Not tstbSearch.Text = "" AndAlso Not tstbSearch.Text = "search roles..." Then Return
         SetSearchBox(False)
     End Sub
     Private Sub ResetRightClickRoles()
@@ -37,6 +38,11 @@ Partial Public Class RosterStripAPIv2_0
             If tstbSearch.Text = "" Then
                 If VisibleRolesAndDepartments.Contains(Me.mnuRightClick.Items(ChildMenu).Text) Then
                     Me.mnuRightClick.Items(ChildMenu).Visible = True
+                    If TypeOf Me.mnuRightClick.Items(ChildMenu) Is ToolStripMenuItem Then
+                        For Each mnuChildItem As ToolStripItem In CType(Me.mnuRightClick.Items(ChildMenu), ToolStripMenuItem).DropDownItems
+                            If VisibleRolesAndDepartments.Contains(mnuChildItem.Text) Then mnuChildItem.Visible = True
+                        Next
+                    End If
                 End If
                 ResetRoles = True
             Else
@@ -64,6 +70,7 @@ Partial Public Class RosterStripAPIv2_0
                                     VisibleRolesAndDepartments.Add(mnuParent.DropDownItems(mnuChild).Text)
                                 End If
                             Else
+                                If mnuParent.DropDownItems(mnuChild).Available AndAlso Not VisibleRolesAndDepartments.Contains(mnuParent.DropDownItems(mnuChild).Text) Then VisibleRolesAndDepartments.Add(mnuParent.DropDownItems(mnuChild).Text)
                                 mnuParent.DropDownItems(mnuChild).Visible = False
                             End If
                         Next
