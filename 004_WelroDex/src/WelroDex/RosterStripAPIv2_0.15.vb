@@ -17,11 +17,10 @@ Partial Public Class RosterStripAPIv2_0
                 DeptIndex(mAction.FirstMinute) = CInt(shiftRoleName(1))
             End If
         End If
-        ' A role is written only to a slot with no role assigned, so an existing role is never
-        ' replaced here.
-        If ShiftRef.Roles.ShiftIndex = 1 AndAlso Not IsRoleAssigned(ShiftRef.Roles(0)) Then
+        ' The role is written to the same slot as above, replacing any role already assigned.
+        If ShiftRef.Roles.ShiftIndex = 1 Then
             Me(0) = CInt(clickedButton.Tag)
-        ElseIf Not IsRoleAssigned(ShiftRef.Roles(mAction.FirstMinute)) Then
+        Else
             Me(mAction.FirstMinute) = CInt(clickedButton.Tag)
         End If
         Me.Refresh()
