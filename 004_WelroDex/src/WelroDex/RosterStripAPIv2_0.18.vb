@@ -69,7 +69,7 @@ Partial Public Class RosterStripAPIv2_0
                         TestValue += 1
                     End If
                     If TestValue < ReturnValue Then
-                        ReturnValue = TestValue
+                        ReturnValue = Max(TestValue, 0)
                     End If
                 End If
             End If
@@ -88,7 +88,7 @@ Partial Public Class RosterStripAPIv2_0
                     PrevDayValue += 1
                 End If
                 If PrevDayValue < ReturnValue Then
-                    ReturnValue = PrevDayValue
+                    ReturnValue = Max(PrevDayValue, 0)
                 End If
             End If
             EndOfPrevDay = Nothing
@@ -127,7 +127,7 @@ Partial Public Class RosterStripAPIv2_0
                         TestValue += 1
                     End If
                     If TestValue < ReturnValue Then
-                        ReturnValue = TestValue
+                        ReturnValue = Max(TestValue, 0)
                     End If
                 End If
             End If
@@ -144,7 +144,7 @@ Partial Public Class RosterStripAPIv2_0
                     NextDayValue += 1
                 End If
                 If NextDayValue < ReturnValue Then
-                    ReturnValue = NextDayValue
+                    ReturnValue = Max(NextDayValue, 0)
                 End If
             End If
             NextDaySpan = Nothing
