@@ -76,6 +76,9 @@ Partial Public Class RosterStripAPIv2_0
         ' Each part is five fields, so any other text is ignored. An empty clipboard splits into
         ' one field and is ignored too.
         If a.Length Mod 5 <> 0 Then Exit Sub
+        For i = 0 To a.Length - 5 Step 5
+            If Not IsNumeric(a(i)) OrElse Not IsNumeric(a(i + 1)) Then Exit Sub
+        Next
 
         ClearInternal(False, mDayPHParts, True, False)
 
@@ -153,6 +156,7 @@ Partial Public Class RosterStripAPIv2_0
                             Else
                                 AddSplit(mDayPHParts, newSplits, "", True, False, "")
                             End If
+                            Exit For
                         Else
                             If newSplits.EndTime > objTemp.EndTime Then
                                 If newSplits.StartTime < objTemp.EndTime Then
@@ -160,7 +164,7 @@ Partial Public Class RosterStripAPIv2_0
                                     ' start where that part ends.
                                     newSplits.StartTime = objTemp.EndTime
                                 End If
-                                AddSplit(mDayPHParts, newSplits, "", True, False, "")
+                                If iCount = ShiftRef.Splits.Count - 1 Then AddSplit(mDayPHParts, newSplits, "", True, False, "")
                             Else
                                 newSplits.EndTime = objTemp.StartTime
                                 AddSplit(mDayPHParts, newSplits, "", True, False, "")
