@@ -101,7 +101,10 @@ Partial Public Class RosterStripAPIv2_0
         TZK = New frmInsertInto(lsRoleInfo, stSpan, iDefault, mInit.LastSlot)
         TZK.ShowDialog(Me)
         ' Nothing is changed before this point, so cancelling leaves the strip untouched.
-        If TZK.RetCancelled = True Then Exit Sub
+        If TZK.RetCancelled = True Then
+            TZK.Dispose()
+            Exit Sub
+        End If
 
 
         Dim sNS As Object
@@ -175,11 +178,12 @@ Partial Public Class RosterStripAPIv2_0
             ' Only the role entry gets the chosen role's index; the later split keeps the copied
             ' value.
             Me(mAction.FirstMinute + 1) = GetRoleIndex(TZK.RetRoleName)
-            msInvalid(mAction.FirstMinute + 1) = ""
+            msInvalid.Insert(mAction.FirstMinute + 1, "")
 
         End If
 
         iMinutes = TZK.RetMinutes
+        TZK.Dispose()
         If mcbSaveLastInsertIntoMinutes IsNot Nothing Then
             ' Stores the chosen length so the next insert can offer it as the default.
             mcbSaveLastInsertIntoMinutes.Invoke(iMinutes)
