@@ -72,13 +72,14 @@ Partial Public Class RosterStripAPIv2_0
                 Next
 
                 'update the shift with the changed allowances
-                ShiftRef.Days(id).OptAllowances = CurrentAllowancesInput
+                ShiftRef.Days(id).OptAllowancesInput = CurrentAllowancesInput
 
                 ' Repaint first, then notify listeners of the change, then ask for a backup.
                 Me.Refresh()
                 RaiseEvent SelectionChanged(Me)
                 RaiseEvent BackupRosterStrip(Me, Nothing)
             End If
+            frmPopup.Dispose()
         End If
 
     End Sub
