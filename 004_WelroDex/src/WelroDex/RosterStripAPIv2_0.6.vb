@@ -41,8 +41,9 @@ Partial Public Class RosterStripAPIv2_0
             Exit Sub
         End If
 
-        ' Only the first Depts.Length entries of msDeptList are set to match Depts; the loop below
+        ' msDeptList is rebuilt to hold exactly the Depts entries; the loop below
         ' overwrites them by index.
+        msDeptList.Clear()
         For i = 0 To Depts.Length - 1
             msDeptList.Add(Depts(i))
         Next
@@ -166,10 +167,10 @@ Partial Public Class RosterStripAPIv2_0
 
                 OptAllowanceShow.Text = "•  Show Additional Allowance Information For Shifts"
 
-                ' Any earlier allowance entry and its handler are removed first, so repeated
+                ' Any earlier allowance entry, its separator and its handler are removed first, so repeated
                 ' refreshes do not stack entries or Click handlers.
                 For OptIndex = mnuRightClick.Items.Count - 1 To 0 Step -1
-                    If mnuRightClick.Items(OptIndex).Name.StartsWith("tsmiSHOW") Then
+                    If mnuRightClick.Items(OptIndex).Name.StartsWith("tsmiSHOW") OrElse mnuRightClick.Items(OptIndex).Name = "tsmiRole_Sep" Then
                         RemoveHandler mnuRightClick.Items(OptIndex).Click, AddressOf showOptAllowScreen
                         mnuRightClick.Items.RemoveAt(OptIndex)
                     End If
