@@ -114,14 +114,20 @@ NextK:
                 If modRebrand.ENABLE_REBRAND AndAlso UseRebrandDarkMode() Then
                     Col = Colours.BACK_COLOUR
                 End If
-                gr.FillRectangle(New SolidBrush(Col), x, y, Wide, Me.Height)
+                Using Fill As New SolidBrush(Col)
+                    gr.FillRectangle(Fill, x, y, Wide, Me.Height)
+                End Using
             ElseIf modRebrand.ENABLE_REBRAND AndAlso UseRebrandDarkMode() Then
-                gr.FillRectangle(New System.Drawing.SolidBrush(NewLook.Colours.modNewLookColours.REBRAND_BG), x, y, Wide, Me.Height)
+                Using Fill As New System.Drawing.SolidBrush(NewLook.Colours.modNewLookColours.REBRAND_BG)
+                    gr.FillRectangle(Fill, x, y, Wide, Me.Height)
+                End Using
             Else
                 gr.FillRectangle(Brushes.White, x, y, Wide, Me.Height)
             End If
         Else
-            gr.FillRectangle(New SolidBrush(Me.Parent.BackColor), x, y, Wide, Me.Height)
+            Using Fill As New SolidBrush(Me.Parent.BackColor)
+                gr.FillRectangle(Fill, x, y, Wide, Me.Height)
+            End Using
         End If
 
         If Not AppSettings.ControlHelpers.CaptureInProgress Then
@@ -131,6 +137,7 @@ NextK:
         End If
         ' Dark mode replaces the pen in both the capture and non-capture cases.
         If modRebrand.ENABLE_REBRAND AndAlso UseRebrandDarkMode() Then
+            If Pen IsNot Pens.Black Then Pen.Dispose()
             Pen = New Pen(Colours.FORE_COLOUR)
         End If
 
@@ -179,6 +186,7 @@ NextK:
                 gr.DrawLine(Pen, x, y + Me.Height - 1, x + Wide, y + Me.Height - 1)
             End If
         End If
+        If Pen IsNot Pens.Black Then Pen.Dispose()
     End Sub
 
 End Class
