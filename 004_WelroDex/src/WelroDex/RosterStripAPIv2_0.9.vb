@@ -34,6 +34,7 @@ Namespace WelroDex
 
             ' During capture, a 7-point font replaces the 8-point one.
             If AppSettings.ControlHelpers.CaptureInProgress = True Then
+                fn.Dispose()
                 fn = New Font(Me.Font.FontFamily, 7, FontStyle.Bold)
                 AppSettings.ControlHelpers.EnsureMontserratFont(fn)
             End If
@@ -126,6 +127,7 @@ Namespace WelroDex
                     Else
                         gr.DrawString(myStr & myStr2, fn, br2, x + cClkInOut.Offset, y, dStr)
                     End If
+                    dStr.Dispose()
                 End If
 
                 If cClkInOut.Modified = True Then
@@ -175,6 +177,13 @@ Namespace WelroDex
 
                 cClkInOut = Nothing
             Next 'each clockin / out mark on the time display
+
+            PenClkIn.Dispose()
+            penIn.Dispose()
+            penClkOut.Dispose()
+            br.Dispose()
+            br2.Dispose()
+            fn.Dispose()
 
         End Sub
 
