@@ -130,6 +130,14 @@ Partial Class RosterStripAPIv2_0
 
         If ShowUntilCloseAndRequired Then
             FIRST_ROLE_MENU_INDEX += 4
+
+            If _comodFiles.GarviDex.AllowFromOpenExtendedTypes Then
+                FIRST_ROLE_MENU_INDEX += 3
+            End If
+
+            If _comodFiles.GarviDex.Custom.AllowMedicalOpenExtendedTypes Then
+                FIRST_ROLE_MENU_INDEX += 4
+            End If
         End If
 
 
