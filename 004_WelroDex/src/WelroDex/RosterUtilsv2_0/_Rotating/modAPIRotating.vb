@@ -187,7 +187,7 @@ Module modAPIRotating
         End With
 
         'Assign the PayGroups to the staff members in the roster and the inbudget status
-        StoreStaffPayGroupsAndInBudgetColumns(store.UpdatedRoster, stfUse, _comodFiles.Groups.GetPayGroupAt(Now))
+        StoreStaffPayGroupsAndInBudgetColumns(store.UpdatedRoster, stfUse, _comodFiles.Groups.GetPayGroupAt(ChangedRotating.StartDate))
 
         ' Without this the request keeps its default of no refresh, and the worker hands back no
         ' rosters.
@@ -422,9 +422,11 @@ Module modAPIRotating
         If locRoster IsNot Nothing Then
             If locRoster.UpdateSucceeded Then
 
-                'Get the updates from the object returned above
-                inoutOrigRoster = locRoster.OrigRoster
-                inoutUpdatedRoster = locRoster.UpdatedRoster
+                If Not locRoster.RefreshStatus.RefreshFailed Then
+                    'Get the updates from the object returned above
+                    inoutOrigRoster = locRoster.OrigRoster
+                    inoutUpdatedRoster = locRoster.UpdatedRoster
+                End If
 
                 If locRoster.ValidationMessages.Count > 0 Then
 
@@ -437,6 +439,7 @@ Module modAPIRotating
                     outError = output
                 End If
 
+                If locRoster.RefreshStatus.RefreshFailed Then outError = locRoster.RefreshStatus.FailReason
                 bSaved = True
 
             Else
