@@ -78,8 +78,8 @@ Public Module modAPIShift
         Dim rv As Integer = 0
         For I As Integer = 0 To Shift.Splits.Count - 1
             ' A split with no role always counts. A split with a role counts only when
-            ' RolesToInclude lists it, so an empty list leaves only role-less splits.
-            If Shift.Splits(I).Role = "" OrElse RolesToInclude.Contains(Shift.Splits(I).Role) Then
+            ' RolesToInclude lists it, and an empty list applies no role filter.
+            If Shift.Splits(I).Role = "" OrElse RolesToInclude.Count = 0 OrElse RolesToInclude.Contains(Shift.Splits(I).Role) Then
                 If ForDepartment = "" OrElse Shift.Splits(I).Department = ForDepartment Then
                     Dim Mins As Integer = _Split.modAPISplit.Minutes(Shift.Splits(I))
                     ' The break comes off only when a split is strictly longer than the threshold.
@@ -106,7 +106,7 @@ Public Module modAPIShift
     Public Function MinutesRostered(Shift As ObsaTo.Core.Roster.Shift, ForDepartments As List(Of String), RolesToInclude As List(Of String), UseBrk As Boolean, InsertBrkWhenLongerThan As Integer, BrkMins As Integer) As Integer
         Dim rv As Integer = 0
         For I As Integer = 0 To Shift.Splits.Count - 1
-            If Shift.Splits(I).Role = "" OrElse RolesToInclude.Contains(Shift.Splits(I).Role) Then
+            If Shift.Splits(I).Role = "" OrElse RolesToInclude.Count = 0 OrElse RolesToInclude.Contains(Shift.Splits(I).Role) Then
                 ' An empty ForDepartments list counts splits from every department.
                 If ForDepartments.Count = 0 OrElse ForDepartments.Contains(Shift.Splits(I).Department) Then
                     Dim Mins As Integer = _Split.modAPISplit.Minutes(Shift.Splits(I))
