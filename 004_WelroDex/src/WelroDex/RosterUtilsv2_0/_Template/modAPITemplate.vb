@@ -244,7 +244,9 @@ Module modAPITemplate
 
         Dim mReturn As DeleteResult = DoProcess(Nothing, AddressOf DeleteProcess, mParam, "", "", False, True, False)
 
-        If mReturn.Succeeded Then
+        If mReturn Is Nothing Then
+            Return False
+        ElseIf mReturn.Succeeded Then
             Return True
         Else
             outError = mReturn.ErrorText
@@ -272,7 +274,9 @@ Module modAPITemplate
 
         Dim mReturn As DeleteResult = DoProcess(Form, AddressOf DeleteProcess, mParam, "", "", False, ReEnableControlsOnSuccess, False)
 
-        If mReturn.Succeeded Then
+        If mReturn Is Nothing Then
+            Return False
+        ElseIf mReturn.Succeeded Then
             Return True
         Else
             modMessageBox.Show(Form, mReturn.ErrorText, My.Application.Info.AssemblyName)
@@ -508,6 +512,7 @@ Module modAPITemplate
                     outError = tmp
                 End If
 
+                If mReturn.RefreshState.RefreshFailed Then outError = mReturn.RefreshState.FailReason
                 Return True
             Else
                 'Returns Value
@@ -562,7 +567,7 @@ Module modAPITemplate
         mParam.WageLochApi = _comodMain.BridaToAPIv2_0
 
         'Store the Pay Group once again in case anything changed
-        ModAPIRosterv2_0.StoreStaffPayGroupsAndInBudgetColumns(mParam.UpdatedRoster, stfUse, _comodFiles.Groups.At(Now()))
+        ModAPIRosterv2_0.StoreStaffPayGroupsAndInBudgetColumns(mParam.UpdatedRoster, stfUse, _comodFiles.Groups.At(ChangedTemplate.StartDate))
 
         'Refresh other Users' Local copies...
         If RefreshLocalCopies Then
