@@ -208,7 +208,7 @@ Partial Module modAPIRosterv2_0
 
                     ' Departments not in Departments.Items get -1, placing them before any
                     ' department whose DisplayIndex is zero or more. Two different unknown
-                    ' departments both get -1 and compare equal without the name tie-break.
+                    ' departments both get -1 and are then ordered by department name.
                     dt1 = -1
 
                     If Departments.Items.ContainsKey(department1) Then
@@ -226,7 +226,7 @@ Partial Module modAPIRosterv2_0
                     End If
 
                     ' Names break ties only when the department strings match exactly. Two
-                    ' departments with the same DisplayIndex also compare equal.
+                    ' departments with the same DisplayIndex are ordered by department name.
                     If department1 = department2 Then
 
                         payCode1 = a.StaffCode
@@ -252,6 +252,8 @@ Partial Module modAPIRosterv2_0
                     Else
 
                         result = dt1.CompareTo(dt2)
+
+                        If result = 0 Then result = String.CompareOrdinal(department1, department2)
 
                     End If
 
