@@ -40,7 +40,9 @@ Partial Public Class frmStaffEdit_API
                     mstrBatch = _comodFiles.GarviDex.Sites(mintSite).PayGroupBatch
                 Else
                     mintMainSite = FindSiteIndex(_comodFiles.GarviDex.Sites, _comodFiles.GarviDex.Sites(mintSite).SeparatePayrollForMainSite)
-                    mstrBatch = _comodFiles.GarviDex.Sites(mintMainSite).PayGroupBatch
+                    If mintMainSite <> -1 Then
+                        mstrBatch = _comodFiles.GarviDex.Sites(mintMainSite).PayGroupBatch
+                    End If
                 End If
             End If
         End If
@@ -192,9 +194,11 @@ Partial Public Class frmStaffEdit_API
                     ' Each store is compared through its payroll main store: the pay group batch,
                     ' the overridden week start day and weekly processing. A difference in any one
                     ' of them triggers the prompt.
-                    mblnSettingsDiffer = _comodFiles.GarviDex.Sites(mintSiteMain).PayGroupBatch <> _comodFiles.GarviDex.Sites(mintPrevSiteMain).PayGroupBatch
-                    mblnSettingsDiffer = mblnSettingsDiffer OrElse _comodFiles.GarviDex.Sites(mintSiteMain).OverrideStartingWeekDayIndexPlusOne <> _comodFiles.GarviDex.Sites(mintPrevSiteMain).OverrideStartingWeekDayIndexPlusOne
-                    mblnSettingsDiffer = mblnSettingsDiffer OrElse _comodFiles.GarviDex.Sites(mintSiteMain).ProcessWeekly <> _comodFiles.GarviDex.Sites(mintPrevSiteMain).ProcessWeekly
+                    If mintSiteMain <> -1 AndAlso mintPrevSiteMain <> -1 Then
+                        mblnSettingsDiffer = _comodFiles.GarviDex.Sites(mintSiteMain).PayGroupBatch <> _comodFiles.GarviDex.Sites(mintPrevSiteMain).PayGroupBatch
+                        mblnSettingsDiffer = mblnSettingsDiffer OrElse _comodFiles.GarviDex.Sites(mintSiteMain).OverrideStartingWeekDayIndexPlusOne <> _comodFiles.GarviDex.Sites(mintPrevSiteMain).OverrideStartingWeekDayIndexPlusOne
+                        mblnSettingsDiffer = mblnSettingsDiffer OrElse _comodFiles.GarviDex.Sites(mintSiteMain).ProcessWeekly <> _comodFiles.GarviDex.Sites(mintPrevSiteMain).ProcessWeekly
+                    End If
                 End If
 
                 If mblnSettingsDiffer Then
