@@ -22,6 +22,7 @@ Partial Public Class SimpleSalonAPI
         Dim FilterList As List(Of String)
         Dim FilterTemplate As String
         Dim lpF As Integer
+        Dim TokenCleared As Boolean
         site = ""
         FilterList = Me.UseSiteInfo.CompanyIDs
         OperatorsList = New List(Of SSoperators)
@@ -37,6 +38,7 @@ Partial Public Class SimpleSalonAPI
                 id = id.Replace("<NEW_LINE>", vbLf)
             End If
             count = 0
+            TokenCleared = False
 Reauth:
             Login()
             ss = New System.Net.WebClient
@@ -46,6 +48,7 @@ Reauth:
             ss.Headers.Add(System.Net.HttpRequestHeader.UserAgent, "bridato")
             ss.Headers.Add(Net.HttpRequestHeader.Authorization, "Bearer " & AuthToken.TokenItem.token)
             json = CallSimpleSalonEndPoint(ss, EP, "POST", id)
+            ss.Dispose()
             Try
                 ' An HTML page is the service's error reply; any other body is parsed as JSON.
                 If json.StartsWith("<!DOCTYPE html>") Then
@@ -56,13 +59,14 @@ Reauth:
                         ' backoff cycles.
                         If count < 5 Then GoTo Reauth
                     End If
-                    If json.Contains("Incorrect login name or password.") Then
+                    If json.Contains("Incorrect login name or password.") AndAlso TokenCleared = False Then
                         ' Clearing the saved token in the master site profile makes the next
                         ' Login() fetch a new one. This path does not add to count.
                         Dim siteInfo As New SimpleSalonSiteInfo(UseSiteInfo.SiteCodeForMasterSite)
                         siteInfo.doRead()
                         siteInfo.LastAuthToken = Nothing
                         siteInfo.doWrite()
+                        TokenCleared = True
                         GoTo Reauth
                     End If
                     myError = JsonHelpers.JsonHelper.FROMJS(Of SSError)(json)
@@ -110,6 +114,7 @@ Reauth:
         Dim ss As System.Net.WebClient
         Dim GotResult As Boolean
         Dim ret As RosterTypesList
+        Dim TokenCleared As Boolean
         ' Only the first company is queried. An empty CompanyIDs list throws here.
         SiteCode = "companies[0]=" & Me.UseSiteInfo.CompanyIDs(0)
         If TestOnly = False Then SiteCode = SiteCode.Replace("<NEW_LINE>", vbLf) _
@@ -126,11 +131,12 @@ Reauth:
         json = CallSimpleSalonEndPoint(ss, EP, "POST", SiteCode)
         Try
             If json.StartsWith("<!DOCTYPE html>") Then
-                If json.Contains("Incorrect login name or password.") Then
+                If json.Contains("Incorrect login name or password.") AndAlso TokenCleared = False Then
                     Dim siteInfo As New SimpleSalonSiteInfo(UseSiteInfo.SiteCodeForMasterSite)
                     siteInfo.doRead()
                     siteInfo.LastAuthToken = Nothing
                     siteInfo.doWrite()
+                    TokenCleared = True
                     GoTo Reauth
                 End If
                 JsonHelpers.JsonHelper.FROMJS(Of SSError)(json)
