@@ -81,7 +81,7 @@ Partial Public Class SimpleSalonAPI
                 ' Each pass sleeps one second and moves keep one second on, so older entries drop
                 ' out of the window until the count allows a send.
                 Do
-                    If Me.ReqPer5Second(keep) > SecondsMax Then
+                    If Me.ReqPer5Second(keep) >= SecondsMax Then
                         Threading.Thread.Sleep(1000)
                         keep = keep.AddSeconds(1)
                     Else
@@ -94,7 +94,7 @@ Partial Public Class SimpleSalonAPI
                 keep = nowtime
 
                 Do
-                    If Me.ReqPerMinute(keep) > MinuteMax Then
+                    If Me.ReqPerMinute(keep) >= MinuteMax Then
                         Threading.Thread.Sleep(1000)
                         keep = keep.AddSeconds(1)
                     Else
