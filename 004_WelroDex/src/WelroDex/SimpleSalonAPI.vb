@@ -61,7 +61,7 @@ Partial Public Class SimpleSalonAPI
         Dim checkTime As Date
         Dim Refreshed As AuthTokenRes
 
-        ' With its own credentials the site keeps its token in UseSiteInfo and never touches
+        ' With its own credentials the site keeps its token in UseSiteInfo and also sets
         ' AuthToken, which the roster request reads.
         If UseSiteInfo.UseMasterSiteAuthentication = False Then
             If UseSiteInfo.LastAuthToken Is Nothing = False Then
@@ -81,12 +81,21 @@ Partial Public Class SimpleSalonAPI
                     .TokenItem = .RequestItem.Authenticate
                 End With
             End If
+            AuthToken = UseSiteInfo.LastAuthToken
             Return UseSiteInfo.LastAuthToken.TokenItem.success
         End If
 
         ' The master site reuses its own stored token and does not read another site's record.
         If UseSiteInfo.IsMasterSite Then
             AuthToken = UseSiteInfo.LastAuthToken
+            If AuthToken Is Nothing Then
+                UseSiteInfo.LastAuthToken = New AuthTokenInfo
+                With UseSiteInfo.LastAuthToken
+                    .RequestItem = New AuthTokenRequest(UseSiteInfo.UserName, UseSiteInfo.Password, UseSiteInfo.CompanyIDs.Item(0))
+                    .TokenItem = .RequestItem.Authenticate
+                End With
+                AuthToken = UseSiteInfo.LastAuthToken
+            End If
         Else
             'here we are using the master site to authenticate a branch or franchise site
             MasterSS = New SimpleSalonSiteInfo(UseSiteInfo.SiteCodeForMasterSite)
@@ -161,11 +170,11 @@ Partial Public Class SimpleSalonAPI
         baseUrl = CStr(LookupString(653068))
         For l = 0 To authTokens.Count - 1
             rosterData = authTokens(l)
-            fDateUniversal = FromDate.ToUniversalTime
+            fDateUniversal = FromDate
             fromDateStr = fDateUniversal.ToString("yyyy-MM-dd")
             ' One day is added so the whole ToDate is included; a ToDate of the 10th sends the
             ' 11th.
-            tDateUniversal = ToDate.AddDays(1).ToUniversalTime
+            tDateUniversal = ToDate.AddDays(1)
             toDateStr = tDateUniversal.ToString("yyyy-MM-dd")
             includeCanceled = True
 
@@ -210,13 +219,16 @@ Partial Public Class SimpleSalonAPI
                     End If
 
                     ' Clears the master site's saved token so the next Login authenticates afresh;
-                    ' this path does not add to errCounter.
+                    ' this path adds to errCounter and the fifth denial is parsed as an error.
                     If resp.Contains("Authentication was denied.") Then
+                        errCounter += 1
                         Dim UseFromSiteInfo = New SimpleSalonSiteInfo(UseSiteInfo.SiteCodeForMasterSite)
                         UseFromSiteInfo.doRead()
                         UseFromSiteInfo.LastAuthToken = Nothing
                         UseFromSiteInfo.doWrite()
-                        Continue Do
+                        If errCounter < retryCount Then
+                            Continue Do
+                        End If
                     End If
 
                     ' Any other error ends the whole call, discarding rosters already fetched for
