@@ -83,7 +83,7 @@ Partial Class SkinPreview
         Me.radNewLook.Size = New System.Drawing.Size(99, 17)
         Me.radNewLook.TabIndex = 2
         Me.radNewLook.TabStop = True
-        Me.radNewLook.Text = "Metro Plugin"
+        Me.radNewLook.Text = "New Look"
         Me.radNewLook.UseVisualStyleBackColor = True
         '
         'rdAndroid
