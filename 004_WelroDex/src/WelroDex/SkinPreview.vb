@@ -24,8 +24,12 @@ Public Class SkinPreview
         ' That leaves a 15 pixel border, since 64 - 15 - 34 = 15.
         Dim bmp As New System.Drawing.Bitmap(64, 64)
         Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
-        g.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(red1, green1, blue1)), New System.Drawing.Rectangle(New System.Drawing.Point(0, 0), New System.Drawing.Size(New System.Drawing.Point(64, 64))))
-        g.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(red2, green2, blue2)), New System.Drawing.Rectangle(New System.Drawing.Point(15, 15), New System.Drawing.Size(New System.Drawing.Point(34, 34))))
+        Using br1 As New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(red1, green1, blue1))
+            g.FillRectangle(br1, New System.Drawing.Rectangle(New System.Drawing.Point(0, 0), New System.Drawing.Size(New System.Drawing.Point(64, 64))))
+        End Using
+        Using br2 As New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(red2, green2, blue2))
+            g.FillRectangle(br2, New System.Drawing.Rectangle(New System.Drawing.Point(15, 15), New System.Drawing.Size(New System.Drawing.Point(34, 34))))
+        End Using
         g.Dispose()
         Return bmp
     End Function
@@ -121,7 +125,9 @@ Public Class SkinPreview
         For a = 0 To Me.Controls.Count - 1
             If TypeOf (Me.Controls.Item(a)) Is ucTopPanel2 Then
                 H = CType(Me.Controls, System.Windows.Forms.Control.ControlCollection).Item(a).Height
+                Dim oldPanel As System.Windows.Forms.Control = Me.Controls.Item(a)
                 Me.Controls.RemoveAt(a)
+                oldPanel.Dispose()
                 Exit For
             End If
         Next
