@@ -62,15 +62,19 @@ Namespace WelroDex
         Dim i As Integer
         Dim Result As String
 
-        Dim TheMD5 = MD5.Create()
+        Using TheMD5 = MD5.Create()
 
         FileObj = File.OpenRead(Filename)
+        Try
         Result = ""
         ' Hash is lowercase hex, two characters per byte: 16 MD5 bytes give 32 characters.
         FileObj.Position = 0 ' Make sure that we are looking at the beginning of the file!
 
         MD5Bytes = TheMD5.ComputeHash(FileObj)
+        Finally
         FileObj.Close()
+        End Try
+        End Using
 
         For i = 0 To MD5Bytes.Length - 1
             Result = Result & MD5Bytes(i).ToString("x2")
@@ -105,9 +109,9 @@ Namespace WelroDex
         If SaveTofilenameOnly = "" Then
             SaveTofilenameOnly = Me.FileStoreFileName
         Else
-            ' Keeps only the text after the last backslash, so a supplied name cannot point
+            ' Keeps only the text after the last backslash or forward slash, so a supplied name cannot point
             ' outside SaveToPath.
-            SaveTofilenameOnly = SaveTofilenameOnly.Split("\"c)(SaveTofilenameOnly.Split("\"c).Length - 1)
+            SaveTofilenameOnly = SaveTofilenameOnly.Split("\"c, "/"c)(SaveTofilenameOnly.Split("\"c, "/"c).Length - 1)
         End If
 
         imageWritePath = SaveToPath & SaveTofilenameOnly
