@@ -28,7 +28,7 @@ Public Class clAudit
             Return #1/1/1900#
         Else
             oTbl = Get_SportalTable("select functiondate from [log].[dbo].[function] " &
-                              "where sitecode = " & u.Squote(SiteCode) & " and functionid = " & u.Squote(FunctionId) & Chr(34))
+                              "where sitecode = " & u.Squote(SiteCode) & " and functionid = " & u.Squote(FunctionId))
         End If
         If (oTbl Is Nothing = True) Then
             Return BaseDate
@@ -198,7 +198,7 @@ Public Class clAudit
                 Next
             Next
             DateStr = Format(FirstDate, "dd-MMM-yyyy")
-            SP_Leave = Get_SportalTable("select [Leave Date], [StaffCode],[Request Id], [RequestText] " & _
+            SP_Leave = Get_SportalTable("select [Leave Date], [End Date], [StaffCode], [Role], [Request Id], [RequestText] " & _
                             "From [jobs].[dbo].[newvwLeaveRequests] " & _
                             "where sitecode = " & u.Squote(SiteCode) & _
                             " and [Leave Date] = " & u.Squote(DateStr))
@@ -212,7 +212,7 @@ Public Class clAudit
                         For ReqNo = 0 To LeaveDates.Items(LineNo).LeaveReqs.Count - 1
                             ' Requests before the cutoff have their id cleared without being
                             ' counted.
-                            If LeaveDates.Items(LineNo).LeaveReqs(ReqNo).Date.Date < ServerDate Then
+                            If LeaveDates.Items(LineNo).LeaveReqs(ReqNo).Date.Date < ServerDate.Date Then
                                 LeaveDates.Items(LineNo).LeaveReqs(ReqNo).ReqId = 0
                             Else
                                 ReqDate = LeaveDates.Items(LineNo).LeaveReqs(ReqNo).Date.Date
