@@ -212,10 +212,10 @@ Partial Public Class frmStaffEdit_API
 					For iSiteIndex As Integer = 0 To ThisOnboarding.Site_Contacts.Count - 1
 						wsiteContact = CStr(GetContactEmail(ThisOnboarding.Site_Contacts(iSiteIndex)))
 
-						' The lower-cased, trimmed containment check stops a site contact from
-						' being added twice to the copy list, including when it matches the
-						' forgot-password address.
-						If Not AddEmailTo.ToLower().Trim().Contains(Trim(wsiteContact.ToLower())) Then
+						' A site contact is added unless its lower-cased, trimmed address is blank or
+						' already one of the addresses in the copy list, the forgot-password address
+						' included.
+						If Trim(wsiteContact) <> "" AndAlso Not Array.Exists(AddEmailTo.ToLower().Split(New String() {CStr(ResolveControlIndex(425256))}, StringSplitOptions.None), Function(s) s.Trim() = Trim(wsiteContact.ToLower())) Then
 							If AddEmailTo <> "" Then
 								AddEmailTo = AddEmailTo & CStr(ResolveControlIndex(425256)) & wsiteContact
 							Else
@@ -244,6 +244,7 @@ Partial Public Class frmStaffEdit_API
 					If (frmPreview.ShowDialog() <> DialogResult.OK) Then
 						' At least one file is too big
 						MessageBoxCompat.ShowMessage(Me, "Cannot save this staff record as at least one of the selected attchements is too big", MsgBoxStyle.OkOnly, Nothing)
+						frmPreview.Dispose()
 						Return result
 					End If
 
@@ -256,6 +257,7 @@ Partial Public Class frmStaffEdit_API
 					' The recipient recorded is the one shown in the preview, not the email box on
 					' this form.
 					SetWelcomeEmailSentTo(StaffMember, GetEmailPreviewRecipient(frmPreview).Text)
+					frmPreview.Dispose()
 
 					ApplyStaffUpdate(GetPinCode(StaffMember), StaffMember, OnBoardingConfig.eUpdateactions.Save)
 
