@@ -523,7 +523,7 @@ Public Module modAPIStaffListItem
         ' value otherwise.
         If StaffListItem.PayGroup <> "" Then
             objSpecificKey = WelroDex.PayDetailsUtilsv2_0._PayLevels.modAPIPayLevels.GetPayLevelItemKey(strPayLevelForStaff, StaffListItem.PayGroup, sPayGroupBatch)
-            If SitePayDetails.Levels.ContainsKey(objSpecificKey) Then
+            If SitePayDetails IsNot Nothing AndAlso SitePayDetails.Levels.ContainsKey(objSpecificKey) Then
                 sngRate = WelroDex.PayDetailsUtilsv2_0._PayLevels.modAPIPayLevels.GetHourlyRate(SitePayDetails.Levels(objSpecificKey), GetAge(StaffListItem, AtDate), AltRateName, False, blnExact, outMapping)
             End If
         End If
