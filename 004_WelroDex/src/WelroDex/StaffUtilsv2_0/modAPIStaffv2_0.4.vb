@@ -76,8 +76,9 @@ Partial Public Module modAPIStaffv2_0
         'we've checked and the employee is in at least one department; 
         'maybe it's this department?
 
+        bInSelection = False
         For x As Integer = 0 To stfUse.Items.Count - 1
-            ' If no item has this code, bInSelection keeps True from the first pass, so True is
+            ' If no item has this code, bInSelection stays False, so False is
             ' returned at the end.
             If stfUse.Items(x).Code = StaffCode Then
                 'Aha! Is that one also in this list, too?
