@@ -102,7 +102,9 @@ Partial Public Module modAPIStaffv2_0
                     Next
                 End If
 
-                UserSettingsStorage.UserSettingsFile.Write(Form, Settings)
+                If SettingsRead = True Then
+                    UserSettingsStorage.UserSettingsFile.Write(Form, Settings)
+                End If
             End If
 
             ' Rebuilt from the filtered list, so the server's UpdatedStaffList is discarded and
@@ -155,12 +157,12 @@ Partial Public Module modAPIStaffv2_0
                                 DNames = Core.JSONSerialise(Depts)
                             End If
 
-                            Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), 0, 0, False, True)
+                            Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), 0, Encoding.ASCII.GetByteCount(StaffJson), False, True)
                                 Mail.Attachments.Add(New Core.EmailMessage.Attachment(StringTable.StringTable.GetMessageText(16502), StaffStream))
                                 StaffStream.Close()
                             End Using
 
-                            Using DeptStream As New MemoryStream(Encoding.ASCII.GetBytes(DNames), 0, 0, False, True)
+                            Using DeptStream As New MemoryStream(Encoding.ASCII.GetBytes(DNames), 0, Encoding.ASCII.GetByteCount(DNames), False, True)
                                 Mail.Attachments.Add(New Core.EmailMessage.Attachment(CStr(CreateObjectFromId(16524)), DeptStream))
                                 DeptStream.Close()
                             End Using
