@@ -26,7 +26,9 @@ Partial Public Module modAPIStaffv2_0
         ' not from the one built above.
         proc = _comodLockForm.DoProcess(Form, AddressOf CheckStaffSiteRemoval, proc, "", "", False, ReEnableControlsOnSuccess, False)
 
-        If proc.Succeeded Then
+        If proc Is Nothing Then
+            Return False
+        ElseIf proc.Succeeded Then
             outSiteUsage = New SiteUsage(proc.SiteUsage2)
             Return True
         Else
@@ -249,7 +251,9 @@ Partial Public Module modAPIStaffv2_0
 
         proc = _comodLockForm.DoProcess(Nothing, AddressOf QueryStaffWithStates, proc, "", "", False, True, False)
 
-        If proc.IsSaved Then
+        If proc Is Nothing Then
+            Return False
+        ElseIf proc.IsSaved Then
             outStaff = proc.StaffStates
             Return True
         Else
