@@ -122,9 +122,9 @@ Public Module modAPITaxTablev2_0
                 End If
 
                 If TaxOffsetClaimed > 0 Then
-                    ' The offset is 19% of the claimed amount, so 500 gives 95. Math.Round
-                    ' defaults to round-half-to-even, so an exact .5 goes to the even dollar.
-                    outComponents.TaxOffset = Math.Round(TaxOffsetClaimed * 0.19, 0)
+                    ' The weekly offset is 1.9% of the claimed annual amount, so 500 gives 10.
+                    ' Math.Round defaults to round-half-to-even, so an exact .5 goes to the even dollar.
+                    outComponents.TaxOffset = Math.Round(TaxOffsetClaimed * 0.019, 0)
                     totalWithholdingAmount = CInt(totalWithholdingAmount - outComponents.TaxOffset)
                 End If
             End If
