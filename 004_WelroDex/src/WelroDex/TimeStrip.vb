@@ -45,7 +45,9 @@ Public Class TimeStrip
 
         For Each oCtl As Control In Controls
             If TypeOf oCtl Is Label Then
-                gr.DrawString(oCtl.Text, oCtl.Font, New SolidBrush(oCtl.ForeColor), x + oCtl.Left, y + oCtl.Top)
+                Using brLabel As New SolidBrush(oCtl.ForeColor)
+                    gr.DrawString(oCtl.Text, oCtl.Font, brLabel, x + oCtl.Left, y + oCtl.Top)
+                End Using
             End If
         Next
     End Sub
@@ -202,18 +204,22 @@ Public Class TimeStrip
             ' The background is filled first. Past-midnight and then public holiday shading are
             ' painted over it, so later fills win.
             rectBackgnd = New Rectangle(0, 0, mBlocks(mBlocks.Count - 1).Right + 1, Height)
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(255, 232, 232, 232)), rectBackgnd)
+            Using brBackgnd As New SolidBrush(Color.FromArgb(255, 232, 232, 232))
+                e.Graphics.FillRectangle(brBackgnd, rectBackgnd)
+            End Using
         End If
 
         'Shade the part of the shift past midnight
         '=========================================
-        If mBlocks.EndTime.Hour > 24 Then
+        If mBlocks.EndTime.Hour >= 24 Then
             x1 = mBlocks.StartTimePos(New clTime(24, 0)) + miOverhangOverShift
             x2 = mBlocks.StartTimePos(mBlocks.EndTime) + miOverhangOverShift
             rectExtent = New Rectangle(x1, 0, x2 - x1, Height)
 
             If ControlHelpers.CaptureInProgress AndAlso UseRebrandDarkMode() Then
-                e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(180, 180, 180)), rectExtent)
+                Using brExtent As New SolidBrush(Color.FromArgb(180, 180, 180))
+                    e.Graphics.FillRectangle(brExtent, rectExtent)
+                End Using
             Else
                 e.Graphics.FillRectangle(Brushes.Black, rectExtent)
             End If
@@ -272,7 +278,9 @@ Public Class TimeStrip
                     e.Graphics.FillRectangle(Brushes.Maroon, rectOfBlock)
                 ElseIf mbNewLookBlockIsPastMidnight(i) Then
                     If ControlHelpers.CaptureInProgress AndAlso UseRebrandDarkMode() Then
-                        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(180, 180, 180)), rectOfBlock)
+                        Using brBlock As New SolidBrush(Color.FromArgb(180, 180, 180))
+                            e.Graphics.FillRectangle(brBlock, rectOfBlock)
+                        End Using
                         daporpmColor = Color.White
                     Else
                         daporpmColor = Color.Yellow
@@ -285,9 +293,13 @@ Public Class TimeStrip
                 ' Vertically centred: Height 20 with text height 15 puts the top at 2.5.
                 rectOfBlock = New RectangleF(rectOfBlock.X, (rectOfBlock.Height - RectWidth) / 2, rectOfBlock.Width, RectWidth)
 
-                e.Graphics.DrawString(GetNewLookTimeStringAndColours(mBlocks(i).Span.StartTime), fontTimeStrip, New SolidBrush(daporpmColor), rectOfBlock, sfNoWrap)
+                Using brText As New SolidBrush(daporpmColor)
+                    e.Graphics.DrawString(GetNewLookTimeStringAndColours(mBlocks(i).Span.StartTime), fontTimeStrip, brText, rectOfBlock, sfNoWrap)
+                End Using
+                sfNoWrap.Dispose()
             End If
         Next
+        fontTimeStrip.Dispose()
     End Sub
 
     Private Function GetNewLookTimeStringAndColours(ByVal FromTime As clTime) As String
