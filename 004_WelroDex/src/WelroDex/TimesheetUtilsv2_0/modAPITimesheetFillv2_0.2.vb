@@ -199,8 +199,9 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                     Dim deptChanged As Boolean = clockDept <> splitDept AndAlso SiteSettings.PromptForDeptAtClockon
 
                                     If hasClockAllowances OrElse roleChanged OrElse deptChanged Then
-                                        ' The department is checked against the staff member only
-                                        ' when allowances are off and a department was clocked.
+                                        ' A clocked department is checked against the staff member. With allowances on, a
+                                        ' department the staff member may not use is dropped and the rest of the clock-on applies.
+                                        If useOptAllow AndAlso clockDept <> "" AndAlso Not IsDepartmentValidForStaff(StaffList, staffPayGroup, shift.StaffCode, clockDept, SoftSettings) Then clockDept = ""
                                         If useOptAllow OrElse clockDept = "" OrElse IsDepartmentValidForStaff(StaffList, staffPayGroup, shift.StaffCode, clockDept, SoftSettings) Then
 
                                             If blockStart < splitEndTime AndAlso blockEnd >= splitStartTime Then
@@ -244,9 +245,9 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                                         If SiteSettings.PromptForRoleAtClockon AndAlso clockRole <> "" AndAlso hasEndOfDayAction Then
                                                             block.Role = clockRole
                                                         End If
+                                                        block.StartTime = blockStartDate
                                                         block.EndTime = blockEndDate
                                                         newSplits.Add(block)
-                                                        remaining.StartTime = blockEndDate
                                                     End If
                                                 Else
                                                     If SiteSettings.PromptForDeptAtClockon AndAlso clockDept <> "" AndAlso hasEndOfDayAction Then
@@ -261,7 +262,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                                     ' remainder.
                                                     If Not useClosestInterval Then
                                                         'the split starts before the clock on - keep the leading part
-                                                        If blockStart > splitStartTime AndAlso splitStartTime < blockEnd Then
+                                                        If blockStart > splitStartTime AndAlso splitStartTime < blockEnd AndAlso blockStartDate > remaining.StartTime Then
                                                             Dim leadSplit As ObsaTo.Core.Roster.Split = _comodMain.Clone(Of ObsaTo.Core.Roster.Split)(remaining)
                                                             leadSplit.EndTime = blockStartDate
                                                             newSplits.Add(leadSplit)
