@@ -189,9 +189,11 @@ Partial Public Module modAPITimesheetFillv2_0
                                 ' Only a clock-in that brings allowance inputs, or a role or
                                 ' department differing from the split's, causes a change.
                                 If (useOptAllows AndAlso clocks(clockIdx).Opt IsNot Nothing AndAlso clocks(clockIdx).Opt.Count > 0) OrElse (clockRole <> splitRole AndAlso Columns.PromptRoleAtClockon) OrElse (clockDept <> splitDept AndAlso Columns.PromptDeptAtClockon) Then
-                                    ' With optional allowances in use, the department check is
-                                    ' bypassed. A department of "" is also let through.
-                                    If useOptAllows OrElse clockDept = "" OrElse CanClockIntoDept(StaffList, staffCode, theShift.StaffCode, clockDept, Departments) Then
+                                    ' With optional allowances in use, a department the staff member may not use
+                                    ' is dropped and the clock-on's allowances and role still apply. A
+                                    ' department of "" is let through without the department check.
+                                    If useOptAllows AndAlso clockDept <> "" AndAlso Not CanClockIntoDept(StaffList, staffCode, theShift.StaffCode, clockDept, Departments) Then clockDept = ""
+                                    If clockDept = "" OrElse CanClockIntoDept(StaffList, staffCode, theShift.StaffCode, clockDept, Departments) Then
                                         ' A clocked period lying wholly outside the split leaves
                                         ' the split unchanged. It is added only if it has positive
                                         ' length and differs from the last split.
@@ -228,7 +230,7 @@ Partial Public Module modAPITimesheetFillv2_0
                                                 End If
                                             End If
                                             ' The clocked period overlaps the working split.
-                                            If newSplit.EndTime >= clockStart AndAlso clockEnd >= newSplit.StartTime Then
+                                            If newSplit.EndTime >= clockStart AndAlso clockEnd > newSplit.StartTime Then
                                                 If Columns.PromptDeptAtClockon AndAlso clockDept <> "" AndAlso useRoleDept Then
                                                     newSplit.Department = clockDept
                                                 End If
@@ -238,7 +240,7 @@ Partial Public Module modAPITimesheetFillv2_0
                                                 If Not wholeShiftClosest Then
                                                     ' The part of the split before the clock-on keeps
                                                     ' the rostered role and department.
-                                                    If clockStart > splitStart AndAlso splitStart < clockEnd Then
+                                                    If clockStart > curSplit.StartTime AndAlso curSplit.StartTime < clockEnd Then
                                                         preSplit = _comodMain.Clone(Of Roster.Split)(curSplit)
                                                         preSplit.EndTime = clockStart
                                                         newSplits.Add(preSplit)
@@ -280,9 +282,9 @@ Partial Public Module modAPITimesheetFillv2_0
                                                 If Columns.PromptRoleAtClockon AndAlso clockRole <> "" AndAlso useRoleDept Then
                                                     newSplit.Role = clockRole
                                                 End If
+                                                newSplit.StartTime = clockStart
                                                 newSplit.EndTime = clockEnd
                                                 newSplits.Add(newSplit)
-                                                curSplit.StartTime = clockEnd
                                             End If
                                         End If
                                     End If
