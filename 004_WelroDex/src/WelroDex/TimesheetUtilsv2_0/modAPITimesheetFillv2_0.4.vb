@@ -141,7 +141,9 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                                         ' A department chosen at clock-on is used only if
                                                         ' the staff member belongs to it. Staff missing from
                                                         ' StaffItems count as not in it. A blank department
-                                                        ' or allowances being in use skips this check.
+                                                        ' skips this check; with allowances in use a department
+                                                        ' the staff member is not in is dropped.
+                                                        If useOptAllow AndAlso currDeptUse <> "" AndAlso Not userInDept Then currDeptUse = ""
                                                         If useOptAllow OrElse currDeptUse = "" OrElse userInDept Then
                                                             If inTime < splitEnd AndAlso outTime >= splitStart Then
                                                                 Dim retSplit As Roster.Split = Clone(Of Roster.Split)(sd)
@@ -180,7 +182,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                                                         retSplit.Opt = BridatoAPIClone(currOpts)
                                                                     End If
                                                                 End If
-                                                                If retSplit.EndTime >= inTime AndAlso outTime >= retSplit.StartTime Then
+                                                                If retSplit.EndTime >= inTime AndAlso outTime > retSplit.StartTime Then
                                                                     ' replace what we want to replace with what we could fit in here
                                                                     If sUserSettings.PromptDeptAtClockon AndAlso currDeptUse <> "" Then
                                                                         If takeRDActs Then
@@ -198,7 +200,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                                                     ' clock-in at 10:00 keeps 09:00–10:00 as rostered,
                                                                     ' and the rest starts at 10:00. sd moves forward so
                                                                     ' the leftover is measured from here.
-                                                                    If Not oneAction AndAlso inTime > splitStart AndAlso splitStart < outTime Then
+                                                                    If Not oneAction AndAlso inTime > splitStart AndAlso splitStart < outTime AndAlso inTime > sd.StartTime Then
                                                                         Dim splitMID As Roster.Split = Clone(Of Roster.Split)(sd)
                                                                         splitMID.EndTime = inTime
                                                                         newSplists.Add(splitMID)
@@ -246,9 +248,9 @@ Namespace WelroDex.TimesheetUtilsv2_0
                                                                             retSplit.Role = currRoleUse
                                                                         End If
                                                                     End If
+                                                                    retSplit.StartTime = inTime
                                                                     retSplit.EndTime = outTime
                                                                     newSplists.Add(retSplit)
-                                                                    sd.StartTime = outTime
                                                                 End If
                                                             ElseIf (sd.EndTime - sd.StartTime).TotalMinutes > 0 Then ' split can't fit at all !!
                                                                 Dim lastSplit As Roster.Split = If(newSplists.Count > 0, newSplists.Item(newSplists.Count - 1), Nothing)
