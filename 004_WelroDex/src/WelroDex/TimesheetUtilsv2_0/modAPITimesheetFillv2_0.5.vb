@@ -62,7 +62,7 @@ Partial Public Module modAPITimesheetFillv2_0
                         Next
                     End If
 
-                    For dayI As Integer = DayIndex To If(FTS, 6, 13)
+                    For dayI As Integer = DayIndex To If(FTS, 13, 6)
                         Dim iDate As Date = StartDate.AddDays(dayI)
                         For iE As Integer = 0 To FillTimes.Days(iDate).Entries.Count - 1
                             Dim iEntry As ClockTimes.Entry = FillTimes.Days(iDate).Entries(iE)
@@ -163,7 +163,7 @@ Partial Public Module modAPITimesheetFillv2_0
                 If UserSettings.PromptDeptAtClockon OrElse UserSettings.PromptRoleAtClockon Then
                     ' Only InsertTimes is updated here, since this overload takes no second week
                     ' of clock times.
-                    For dayI As Integer = DayIndex To If(FTS, 6, 13)
+                    For dayI As Integer = DayIndex To If(FTS, 13, 6)
                         Dim iDate As Date = StartDate.AddDays(dayI)
                         For iE As Integer = 0 To InsertTimes.Days(iDate).Entries.Count - 1
                             Dim iEntry As ClockTimes.Entry = InsertTimes.Days(iDate).Entries(iE)
@@ -212,7 +212,7 @@ Partial Public Module modAPITimesheetFillv2_0
 
                     ' Only the first clock entry for the employee on each date is kept, keyed by
                     ' date.
-                    For i As Integer = 0 To If(FTS, 6, 13)
+                    For i As Integer = 0 To If(FTS, 13, 6)
                         Dim iDate As Date = StartDate.AddDays(i)
                         For e As Integer = 0 To InsertTimes.Days(iDate).Entries.Count - 1
                             If CStr(InsertTimes.Days(iDate).Entries(e).StaffId) = StaffItem.Code Then
