@@ -164,9 +164,9 @@ Partial Public Module modAPITimesheetFillv2_0
                     ' entirely.
                     If OverLap = Missing(S).EndTime.Subtract(Missing(S).StartTime).TotalMinutes Then
                         Missing.RemoveAt(S)
-                    ElseIf Missing(S).StartTime = MissingFromThisList(SS).StartTime Then
+                    ElseIf MissingFromThisList(SS).StartTime <= Missing(S).StartTime Then
                         Missing(S).StartTime = Missing(S).StartTime.AddMinutes(OverLap)
-                    ElseIf Missing(S).EndTime = MissingFromThisList(SS).EndTime Then
+                    ElseIf MissingFromThisList(SS).EndTime >= Missing(S).EndTime Then
                         Missing(S).EndTime = Missing(S).EndTime.AddMinutes(-OverLap)
                     Else
                         ' Otherwise the piece is cut around the roster split, so 08:00-17:00 less
@@ -248,9 +248,9 @@ Partial Public Module modAPITimesheetFillv2_0
                 If GroupClock_WeekOne IsNot Nothing Then
                     EmpIDX = GroupClock_WeekOne.Days(iClockdate).Entries.IndexOf(RosterShift.StaffCode)
                     If EmpIDX >= 0 Then
-                        Dim ClockedInAtRole As String = GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes(0).ClockedIntoRole
                         hasClock = GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes.Count > 0
                         If hasClock Then
+                            Dim ClockedInAtRole As String = GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes(0).ClockedIntoRole
                             OutRole = GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes(GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes.Count - 1)
                             ' InRole is the first clock-in of the day, falling back to the first
                             ' entry when none is a clock-in. OutRole is always the last entry.
@@ -268,9 +268,9 @@ Partial Public Module modAPITimesheetFillv2_0
                 If GroupClock_WeekTwo IsNot Nothing Then
                     EmpIDX = GroupClock_WeekTwo.Days(iClockdate - 7).Entries.IndexOf(RosterShift.StaffCode)
                     If EmpIDX >= 0 Then
-                        Dim ClockedInAtRole As String = GroupClock_WeekTwo.Days(iClockdate - 7).Entries(EmpIDX).ClockTimes(0).ClockedIntoRole
                         hasClock = GroupClock_WeekTwo.Days(iClockdate - 7).Entries(EmpIDX).ClockTimes.Count > 0
                         If hasClock Then
+                            Dim ClockedInAtRole As String = GroupClock_WeekTwo.Days(iClockdate - 7).Entries(EmpIDX).ClockTimes(0).ClockedIntoRole
                             Dim Day As Integer = iClockdate - 7
                             OutRole = GroupClock_WeekTwo.Days(Day).Entries(EmpIDX).ClockTimes(GroupClock_WeekTwo.Days(Day).Entries(EmpIDX).ClockTimes.Count - 1)
                             InRole = GroupClock_WeekTwo.Days(Day).Entries(EmpIDX).ClockTimes(0)
