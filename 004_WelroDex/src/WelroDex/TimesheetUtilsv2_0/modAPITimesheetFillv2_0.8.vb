@@ -170,7 +170,7 @@ Partial Public Module modAPITimesheetFillv2_0
             ' The pre-clock and final shifts take a clock's allowance inputs as they are. Only the
             ' paired shifts pass them through ValidateInputs.
             If useOptAllows AndAlso (_iModification1 < _ClockIns.Count) Then ssOpts = _ClockIns(0).OptAllow
-            If siteSettings.PromptForRoleAtClockon AndAlso (_iModification1 < _ClockIns.Count) Then ssRole = _ClockIns(_iModification1).ClockedIntoRole
+            If siteSettings.PromptForRoleAtClockon AndAlso (_iModification1 < _ClockIns.Count) Then ssRole = _ClockIns(0).ClockedIntoRole
             AddLegacySplit(shift, staffPayGroup, 0, defaultDept,
                                        ssDepartment,
                                        rWkAMShift, Nothing, _startDate, _finishDate.Value, _nextLaterDate, date1, dayNo, payG, settings, siteSettings, allOpts, ssRole, ssOpts)
@@ -311,10 +311,10 @@ Partial Public Module modAPITimesheetFillv2_0
                 _i2Modification1 = 1
             End If
 
-            ' This test includes the period's last day. If the next day falls after week B's end,
+            ' This test excludes the period's last day. If the next day falls after week B's end,
             ' neither lookup below runs and _i2Modification2 stays 0. ClockTimeEntry is only
-            ' checked for dates past the period.
-            If date1.Date <= rosterStartDate.AddDays(If(settings.FortnightlyTimesheet, 13, 6)) Then
+            ' checked from the period's last day on.
+            If date1.Date < rosterStartDate.Date.AddDays(If(settings.FortnightlyTimesheet, 13, 6)) Then
                 If _ClockIns(_ClockIns.Count - 1).IsClockIn Then 'Must be a clock in for beginning shift then
                     If date1.Date.AddDays(1) <= ClkTmWeekA.EndDate.Date Then 'next clock time day is in week A
                         Dim _e2Index As Integer = EntryLookupModule.FindEntryIndex(ClkTmWeekA.Days(date1.AddDays(1)), CLng(shift.StaffCode)) 'Holds the index of an existing or new clocktimes.entry (RC).
@@ -376,7 +376,7 @@ Partial Public Module modAPITimesheetFillv2_0
             Dim ssRole As String = ""
             Dim ssOpts As List(Of OptAllowance.Input) = Nothing
             If useOptAllows AndAlso (_i2Modification1 < _ClockIns.Count) Then ssOpts = _ClockIns(0).Opt
-            If userSets.PromptRoleAtClockon AndAlso (_i2Modification1 < _ClockIns.Count) Then ssRole = _ClockIns(_i2Modification1).ClockedIntoRole
+            If userSets.PromptRoleAtClockon AndAlso (_i2Modification1 < _ClockIns.Count) Then ssRole = _ClockIns(0).ClockedIntoRole
             AddSplit(date1, shift, staffPayGroup, 0, defaultDept,
                                        ssDepartment,
                                        rostershift, Nothing, _finishDate, _nextLaterDate.Value, _nexttime, rosterStartDate, payG, settings, userSets, allOpts, ssRole, ssOpts)
