@@ -64,7 +64,6 @@ Partial Public Module modAPITimesheetv2_0
             For J As Integer = day.Shifts.Count - 1 To 0 Step -1
                 If day.Shifts.Item(J).StaffCode = staffCode Then
                     day.Shifts.RemoveAt(J)
-                    Exit For
                 End If
             Next
         Next
