@@ -116,7 +116,7 @@ Partial Public Module modAPITimesheetv2_0
                         OneTimesheet.Terminations.Add(Term)
                     End If
                 End If
-            Else
+            End If
                 'Do the award rates now
                 Dim listAltRate As New List(Of clStaff.clAltRate)()
                 For i = 0 To Timesheet.Staff.Item(StaffNum).AltRates.Count - 1
@@ -132,7 +132,6 @@ Partial Public Module modAPITimesheetv2_0
                 OneTimesheet.AddWageRate(Timesheet.Staff(StaffNum).Code, Timesheet.Staff(StaffNum).BaseHourlyRate, _
                                     Not Timesheet.Staff(StaffNum).BaseHourlyRate = Timesheet.Staff(StaffNum).RateLastTS, listAltRate, _
                                     Timesheet.Staff(StaffNum).Email, Timesheet.Staff(StaffNum).Email <> Timesheet.Staff(StaffNum).EmailLastTS)
-            End If
         Next
 
         'Do the adjustments
