@@ -86,7 +86,7 @@ Partial Public Module modAPITimesheetv2_0
                             astrRateName = PayGroupUtilsv2_0.modAPIPayGroupv2_0.NameOrAltBaseRate(SitePaygroup.Columns(lCol))
                             If CheckedAlreadyAlts.Contains(astrRateName) = False Then
                                 StaffList.Items(i).AltRates(astrRateName).Rate =
-                                StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetAltHourlyRate(StaffList.Items(i), astrRateName, StartDate, tmpPayDetails, _
+                                StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetAltHourlyRate(StaffList.Items(i), astrRateName, dtWeekStart, tmpPayDetails, _
                                                                                                    SiteGarviDex, True, "")
                                 CheckedAlreadyAlts.Add(astrRateName)
                             End If
