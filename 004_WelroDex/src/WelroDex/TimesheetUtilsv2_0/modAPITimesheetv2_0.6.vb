@@ -167,7 +167,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                 NewShift.StaffCode = Code
                 NewSplit = New ObsaTo.Core.Timesheet.Split
                 NewSplit.Department = NewDeptCode
-                NewSplit.TSColumns(ColIndex).MinsNoSpanTimes1000 = NewValue * 60 'The actual pay times here are minutes with secs set to 0.
+                NewSplit.TSColumns(ColIndex).MinsNoSpanTimes1000 = NewValue * 60 * 1000 'The actual pay times here are minutes with secs set to 0.
                 NewShift.Splits.Add(NewSplit)
                 subRet.Days.Item(subRet.StartDate).Shifts.Add(NewShift)
                 Exit Sub
