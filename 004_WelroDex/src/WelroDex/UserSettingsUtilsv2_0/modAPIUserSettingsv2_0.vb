@@ -165,6 +165,8 @@ Partial Public Module modAPIUserSettingsv2_0
 
         If Depts.CentralControl Then
             UserSettingsDepartments.ControlledBy = DeptsControlledBy.CENTRAL
+        ElseIf UserSettingsDepartments.ControlledBy = DeptsControlledBy.CENTRAL Then
+            UserSettingsDepartments.ControlledBy = Nothing
         End If
 
         UserSettingsDepartments.Items.Clear()
