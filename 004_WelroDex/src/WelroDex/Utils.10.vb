@@ -142,6 +142,7 @@ Namespace WelroDex
             Dim totallines As String
             Dim aStr As String
             Dim HdrStr As String
+            Dim bFirstLine As Boolean = True
 
             line = ""
             totallines = ""
@@ -214,8 +215,13 @@ Namespace WelroDex
                     line = line & aStr
                     If Column < Col2 Then line = line + vbTab
                 Next
-                ' Each row is preceded by a newline, so the text starts with a line break.
-                totallines = totallines & vbNewLine & line
+                ' Rows after the first are preceded by a newline.
+                If bFirstLine Then
+                    totallines = totallines & line
+                    bFirstLine = False
+                Else
+                    totallines = totallines & vbNewLine & line
+                End If
             Next
 
             'Just before we return the data, insert the headers
@@ -230,8 +236,8 @@ Namespace WelroDex
             Dim sFileSysName As String
             Dim strInfo() As String
 
-            sVolName = ""
-            sFileSysName = ""
+            sVolName = New String(ChrW(0), 255)
+            sFileSysName = New String(ChrW(0), 255)
 
             ' Five slots, but only 1 to 3 are filled below. Slots 0 and 4 stay Nothing.
             ReDim strInfo(4)
