@@ -131,6 +131,8 @@ Partial Public Class Utils
                     DockTab = New C1.Win.C1Command.C1DockingTabPage
                     DockTab.Name = FormObject.Text
                     TabExists = False
+                Else
+                    TabExists = True
                 End If
             Catch ex As Exception
                 DockTab = New C1.Win.C1Command.C1DockingTabPage
