@@ -167,7 +167,7 @@ Partial Public Class PayrollExporter
                                     sStatus = ""
                                     mRestartSession = True
                                     db = New clDB_Reckon_IIF_File
-                                    db.Initialise(Form, Mappings, inoutParentFilePath, PeriodEndDate)
+                                    If Not db.Initialise(Form, Mappings, inoutParentFilePath, PeriodEndDate) Then Return prn
                                 Else
                                     Exit Do
                                 End If
@@ -184,7 +184,7 @@ Partial Public Class PayrollExporter
                                     sStatus = ""
                                     mRestartSession = True
                                     db = New clDB_Reckon_IIF_File
-                                    db.Initialise(Form, Mappings, inoutParentFilePath, PeriodEndDate)
+                                    If Not db.Initialise(Form, Mappings, inoutParentFilePath, PeriodEndDate) Then Return prn
                                 Else
                                     ' After the switch is declined, a second question decides
                                     ' whether to skip this site and continue or to stop. No is the
