@@ -44,7 +44,7 @@ Namespace WelroDex.Xero
             ' user is not counted. Both exit paths restart it.
             Call _elapsedTimer.Stop()
 
-            Dim frm As New frmXeroAuth
+            Using frm As New frmXeroAuth
 
             frm.Text = StringResources2.StringTable.GetMessageText(296504)
             frm.Incorrect = _authFailed
@@ -100,6 +100,7 @@ Namespace WelroDex.Xero
 
                 End If
             End If
+            End Using
 
             ' Clicks the first link whose text matches any of the three captions, and only that
             ' one.

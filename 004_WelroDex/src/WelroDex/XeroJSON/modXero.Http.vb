@@ -118,7 +118,7 @@ Namespace WelroDex.XeroJSON
         ''' back.
         ''' </summary>
         Private Sub AutomateXeroAuth(ByVal wb As WebBrowser)
-            Dim frm As New frmXeroAuth
+            Using frm As New frmXeroAuth
 
             ' The timer is paused while the dialog waits on the user.
             If ApiStopwatch IsNot Nothing Then ApiStopwatch.Stop()
@@ -154,6 +154,7 @@ Namespace WelroDex.XeroJSON
                     End If
                 Next
             End If
+            End Using
 
             For Each link As HtmlElement In wb.Document.GetElementsByTagName(Global.StringTable.StringTable.GetMessageText(188440))
                 If link.InnerText = Global.StringTable.StringTable.GetMessageText(188550) OrElse
