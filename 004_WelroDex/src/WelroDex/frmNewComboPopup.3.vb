@@ -37,6 +37,7 @@ Partial Public Class frmNewComboPopup
         Me.NewTitleBar1.Text = CStr(LookupItemByIndex(443332))
     End Sub
     Public Sub ClearOldControls()
+        If ControlList Is Nothing Then Exit Sub
         For i = 0 To ControlList.Count - 1
             If TypeOf ControlList(i) Is NewButton Then
                 RemoveHandler CType(ControlList(i), NewButton).Click, AddressOf nbClick
