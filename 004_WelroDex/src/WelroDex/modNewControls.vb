@@ -16,15 +16,15 @@ Public Module modNewControls
         ' The width and height are cut by one because a one-pixel pen covers the right and bottom
         ' edge pixels. For a 100x40 client area the path spans columns 0 to 99 and rows 0 to 39,
         ' which all stay inside the control.
-        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter)
+        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter), DrawPen As New Pen(colour), DrawBrush As New SolidBrush(colour)
             graphics.SmoothingMode = SmoothingMode.None   ' this will ensure we get a single pixel width path
-            graphics.DrawPath(New Pen(colour), DrawPath)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Left + 2, DrawArea.Top + 2, 2, 1)
+            graphics.DrawPath(DrawPen, DrawPath)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Top + 2, 2, 1)
             ' ClientRectangle always starts at 0,0, so Width - 3 is two pixels in from the right
             ' edge.
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Width - 3, DrawArea.Top + 2, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Width - 3, DrawArea.Height - 3, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Left + 2, DrawArea.Height - 3, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Width - 3, DrawArea.Top + 2, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Width - 3, DrawArea.Height - 3, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Height - 3, 1, 1)
         End Using
     End Sub
 
@@ -64,21 +64,21 @@ Public Module modNewControls
 
     Public Sub DrawRoundedRectangleOffset(ByVal control As System.Windows.Forms.Control, ByVal graphics As Graphics, ByVal colour As Color, Optional ByVal OffsetLeft As Integer = 0, Optional ByVal OffsetTop As Integer = 0, Optional ByVal OffsetWidth As Integer = 0, Optional ByVal OffsetHeight As Integer = 0, Optional ByVal CornerDiameter As Integer = 16)
         Dim DrawArea As Rectangle = control.ClientRectangle
-        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left + OffsetLeft, DrawArea.Top + OffsetTop, DrawArea.Width + OffsetWidth - 1, DrawArea.Height + OffsetHeight - 1), CornerDiameter)
+        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left + OffsetLeft, DrawArea.Top + OffsetTop, DrawArea.Width + OffsetWidth - 1, DrawArea.Height + OffsetHeight - 1), CornerDiameter), DrawPen As New Pen(colour), DrawBrush As New SolidBrush(colour)
             graphics.SmoothingMode = SmoothingMode.None   ' this will ensure we get a single pixel width path
-            graphics.DrawPath(New Pen(colour), DrawPath)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Left + OffsetLeft + 2, DrawArea.Top + OffsetTop + 2, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Width + OffsetWidth - 3, DrawArea.Top + OffsetTop + 2, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Width + OffsetWidth - 3, DrawArea.Height + OffsetHeight - 3, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Left + OffsetLeft + 2, DrawArea.Height + OffsetHeight - 3, 1, 1)
+            graphics.DrawPath(DrawPen, DrawPath)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + OffsetLeft + 2, DrawArea.Top + OffsetTop + 2, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Width + OffsetWidth - 3, DrawArea.Top + OffsetTop + 2, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Width + OffsetWidth - 3, DrawArea.Height + OffsetHeight - 3, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + OffsetLeft + 2, DrawArea.Height + OffsetHeight - 3, 1, 1)
         End Using
     End Sub
 
     Public Sub FillRoundedRectangle(ByVal control As System.Windows.Forms.Control, ByVal graphics As Graphics, ByVal colour As Color, Optional ByVal CornerDiameter As Integer = 16)
         Dim DrawArea As Rectangle = control.ClientRectangle
-        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter)
+        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter), DrawBrush As New SolidBrush(colour)
             graphics.SmoothingMode = SmoothingMode.None   ' this will ensure we get a single pixel width path
-            graphics.FillPath(New SolidBrush(colour), DrawPath)
+            graphics.FillPath(DrawBrush, DrawPath)
         End Using
     End Sub
 
