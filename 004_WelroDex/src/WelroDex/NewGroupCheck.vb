@@ -53,6 +53,7 @@ Partial Public Class NewGroupCheck
         Dim f As System.Drawing.Font = Me.Font
         AppSettings.ControlHelpers.EnsureMontserratFont(f)
         Me.Font = f
+        mbRunning = False
         Me.ncbMain.Font = Me.Font
     End Sub
     Private Sub NewGroupCheck_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.EnabledChanged

@@ -98,6 +98,7 @@ Public Class NewGroupOption
         Dim newFont As Font = Me.Font
         AppSettings.ControlHelpers.EnsureMontserratFont(newFont)
         Me.Font = newFont
+        mbfontchanged = False
         Me.nraMain.Font = Me.Font
 
     End Sub
