@@ -96,6 +96,7 @@ Partial Public Module modAPIRosterv2_0
 
         Dim Results As DeleteResult = _comodLockForm.DoProcess(Form, AddressOf DeleteRoster, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
+        If Results Is Nothing Then Return False
         If Results.IsActive Then
 
             '#Post#
@@ -136,6 +137,7 @@ Partial Public Module modAPIRosterv2_0
 
         Dim Results As DeleteResult = _comodLockForm.DoProcess(Form, AddressOf DeletePublishedRoster2, Args, "", "", Nothing, ReEnableControlsOnSuccess, False)
 
+        If Results Is Nothing Then Return False
         If Results.IsActive Then
 
             '#Post#

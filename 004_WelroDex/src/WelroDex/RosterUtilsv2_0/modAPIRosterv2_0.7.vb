@@ -148,6 +148,7 @@ Partial Public Module modAPIRosterv2_0
         Params.StartDate = StartDate
         Params.CoreRef = WL
         Result = DoProcess(Nothing, AddressOf DeleteRoster, Params, "", "", False, True, False)
+        If Result Is Nothing Then Return False
         ' IsActive marks a successful delete. On failure the message is carried in Name.
         If Result.IsActive Then
             Return (True)
@@ -167,6 +168,7 @@ Partial Public Module modAPIRosterv2_0
         Params.StartDate = StartDate
         Params.CoreRef = WL
         result = DoProcess(Nothing, AddressOf DeletePublishedRoster2, Params, "", "", False, True, False)
+        If result Is Nothing Then Return False
         If result.IsActive Then
             Return (True)
         Else

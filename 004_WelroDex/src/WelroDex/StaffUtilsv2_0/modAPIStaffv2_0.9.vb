@@ -38,8 +38,8 @@ Partial Public Module modAPIStaffv2_0
 #Region "Dependency Processing"
 
     ''' <summary>
-    ''' On success only outSiteUsage is set and True is returned. On failure only outError is set
-    ''' and False is returned.
+    ''' On success only outSiteUsage is set and True is returned. On failure False is returned;
+    ''' outError is set only when the check reports an error, and a cancelled job leaves it as it was.
     ''' </summary>
     Public Function ValidateSiteRemoval(ByVal WL As Core, ByVal SiteName As String, ByVal StaffId As Long, ByVal SiteCodesToRemove As List(Of String), ByRef outSiteUsage As SiteUsage, ByRef outError As String) As Boolean
         Dim p As New SiteRemovalRequest
@@ -59,6 +59,7 @@ Partial Public Module modAPIStaffv2_0
             False _
         )
 
+        If r Is Nothing Then Return False
         If r.Succeeded = True Then
             outSiteUsage = New SiteUsage(r.SiteUsage2)
             Return True
