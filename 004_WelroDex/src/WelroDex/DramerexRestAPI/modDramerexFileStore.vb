@@ -120,7 +120,7 @@ Public Module modDramerexFileStore
             If SaveTofilenameOnly = "" Then
                 SaveTofilenameOnly = Me.FileStoreFileName
             Else
-                SaveTofilenameOnly = SaveTofilenameOnly.Split("\"c)(SaveTofilenameOnly.Split("\"c).Length - 1)
+                SaveTofilenameOnly = SaveTofilenameOnly.Split("\"c, "/"c)(SaveTofilenameOnly.Split("\"c, "/"c).Length - 1)
             End If
             FullPathFileName = SaveToPath & SaveTofilenameOnly
             compressed_bytes = Convert.FromBase64String(Me.FileStoreFile)
