@@ -82,9 +82,9 @@ Namespace WelroDex.TimesheetUtilsv2_0
                     End If
 
                     ' Last day of the period is start + 6, or start + 13 for fortnightly
-                    ' timesheets. Up to that day the next day's records in clockTimess decide
+                    ' timesheets. Before that day the next day's records in clockTimess decide
                     ' whether a trailing clock-on closes after midnight.
-                    If shiftDate.Date <= startOfPeriod.AddDays(If(ls.FortnightlyTimesheet, 13, 6)) Then
+                    If shiftDate.Date < startOfPeriod.Date.AddDays(If(ls.FortnightlyTimesheet, 13, 6)) Then
 
                         If ces.Item(ces.Count - 1).IsClockIn = True Then
                             Dim dtEntries As ClockTimes.Entry = Nothing
@@ -110,7 +110,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
                             End If
                         End If
                     Else
-                        ' After the period's last day, prevClockinEntries is used instead of the
+                        ' On the period's last day, prevClockinEntries is used instead of the
                         ' next day's records; its first record being a clock-off adds a closing
                         ' piece.
                         If prevClockinEntries IsNot Nothing AndAlso prevClockinEntries.Times.Count > 0 AndAlso prevClockinEntries.Times(0).IsClockIn = False Then EndIT = 1
@@ -141,7 +141,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
 
                 If useOptAllows AndAlso StartIT < ces.Count Then _optAllowance = ces.Item(0).Opt
 
-                If staffSettings.PromptRoleAtClockon AndAlso StartIT < ces.Count Then stringClockedIntoRole = ces.Item(StartIT).ClockedIntoRole
+                If staffSettings.PromptRoleAtClockon AndAlso StartIT < ces.Count Then stringClockedIntoRole = ces.Item(0).ClockedIntoRole
 
                 ' Arguments go in the order prevClockOut, clockIn, clockOut, nextClockIn. So this
                 ' piece runs from business start to the first clock-off, with the next clock-on as
