@@ -9,6 +9,8 @@ Partial Public Class RetroRoster
     Inherits System.Windows.Forms.Form
 
     Private mainGrid As C1.Win.C1FlexGrid.C1FlexGrid
+    Private ReadOnly _printHeaderFont As New Font("Times New Roman", 14, FontStyle.Bold)
+    Private ReadOnly _printFooterFont As New Font("Times New Roman", 8, FontStyle.Italic)
 
     ''' <summary>The key column of the week grids, which holds each row's staff code.</summary>
     Private Const C_VALUE As String = "<KeyColumn>"
@@ -115,7 +117,7 @@ Partial Public Class RetroRoster
 
         weekCount = 1
         Dim pd As New PrintDialog
-        pd.ShowDialog()
+        If pd.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' A 7-day cycle prints week 1 only; any other cycle length prints both weeks.
         If _cycleLength = 7 Then weekCount = 1 Else weekCount = 2
         wage2 = weekCount
@@ -126,8 +128,8 @@ Partial Public Class RetroRoster
             grd.PrintParameters.PrintDocument.PrinterSettings = pd.PrinterSettings
             ' The last column is hidden only for the print and shown again once PrintGrid returns.
             grd.Cols(grd.Cols.Count - 1).Visible = False
-            grd.PrintParameters.HeaderFont = New Font("Times New Roman", 14, FontStyle.Bold)
-            grd.PrintParameters.FooterFont = New Font("Times New Roman", 8, FontStyle.Italic)
+            grd.PrintParameters.HeaderFont = _printHeaderFont
+            grd.PrintParameters.FooterFont = _printFooterFont
             footerText = NAME_DATE_LINE & Format(Now, DATE_ymd) & D_VBar
             grd.PrintParameters.Footer = footerText
             wkp2 = WEEK & wage1.ToString()

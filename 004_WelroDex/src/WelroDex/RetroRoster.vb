@@ -27,8 +27,12 @@ Partial Public Class RetroRoster
         ' The Finally makes sure the base form is always disposed, even if disposing the
         ' components throws.
         Try
-            ' Components are released only on an explicit Dispose call, and only if the container
-            ' was ever created.
+            ' The print fonts and the components are released only on an explicit Dispose call,
+            ' the components only if the container was ever created.
+            If disposing Then
+                _printHeaderFont.Dispose()
+                _printFooterFont.Dispose()
+            End If
             If disposing AndAlso _components IsNot Nothing Then
                 _components.Dispose()
             End If
