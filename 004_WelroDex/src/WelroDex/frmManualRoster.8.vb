@@ -113,7 +113,7 @@ Partial Public Class frmManualRoster
         Next
         Rw = FirstEmptyRow
 
-        If ThisStaff.IndexOf(StaffCode, True) > 0 Then
+        If ThisStaff.IndexOf(StaffCode, True) >= 0 Then
             theText = ThisStaff(ThisStaff.IndexOf(StaffCode, True)).FullName(True, True, True, False)
         Else
             theText = StaffCode
