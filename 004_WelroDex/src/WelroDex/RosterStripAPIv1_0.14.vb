@@ -81,8 +81,8 @@ Partial Public Class RosterStripAPIv1_0
             nextSplit = Nothing
         End If
 
-        'Nothing to create if no time is left
-        If (NewSplitEndTime <= NewSplitStartTime) Then Exit Sub
+        'Nothing to create if no time, or too little, is left
+        If (NewSplitEndTime <= NewSplitStartTime) OrElse NewSplitEndTime - NewSplitStartTime < Math.Min(mInit.EndX, mInit.StartX) Then Exit Sub
 
         'Create New Split
         NewSplit = New SolriNia.Core.Split

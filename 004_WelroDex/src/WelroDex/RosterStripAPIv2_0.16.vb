@@ -116,8 +116,8 @@ Partial Public Class RosterStripAPIv2_0
             loNextDayShift = Nothing
         End If
 
-        ' Clamping can leave no room, and then nothing is created.
-        If loNewEnd <= loNewShift Then
+        ' Clamping can leave no room, or too little, and then nothing is created.
+        If loNewEnd <= loNewShift OrElse loNewEnd - loNewShift < Math.Min(mInit.LastSlot, mInit.Index) Then
             Exit Sub
         End If
 
