@@ -196,7 +196,7 @@ Partial Public Class frmLorvoNoConfig
 
                                         ' A company with no site mapping leaves its row unchanged.
                                         If OpSite Is Nothing Then
-                                            Debugger.Break()
+                                            If Debugger.IsAttached Then Debugger.Break()
                                         ElseIf Not OpSite.IsJV() AndAlso Not CurrSite.IsJV() AndAlso OpSite.CentralSiteCode = CurrSite.CentralSiteCode Then
                                             SameOperatorStaff(OpIdx)(StaffDTNames.StaffCode) = CurrStaffRow(StaffDTNames.StaffCode)
                                         End If
