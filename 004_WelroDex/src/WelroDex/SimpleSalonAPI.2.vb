@@ -129,6 +129,7 @@ Reauth:
         ss.Headers.Add(System.Net.HttpRequestHeader.UserAgent, "bridato")
         ss.Headers.Add(Net.HttpRequestHeader.Authorization, "Bearer " & AuthToken.TokenItem.token)
         json = CallSimpleSalonEndPoint(ss, EP, "POST", SiteCode)
+        ss.Dispose()
         Try
             If json.StartsWith("<!DOCTYPE html>") Then
                 If json.Contains("Incorrect login name or password.") AndAlso TokenCleared = False Then
@@ -176,6 +177,7 @@ Reauth:
         ss.Headers.Add(System.Net.HttpRequestHeader.UserAgent, "bridato")
         ss.Headers.Add(Net.HttpRequestHeader.Authorization, "Bearer " & AuthToken.TokenItem.token)
         json = CallSimpleSalonEndPoint(ss, EP, "POST", SiteCode)
+        ss.Dispose()
         Try
             If json.StartsWith("<!DOCTYPE html>") Then
                 JsonHelpers.JsonHelper.FROMJS(Of SSError)(json)

@@ -201,6 +201,7 @@ Partial Public Class SimpleSalonAPI
                 wClient.Headers.Add(HttpRequestHeader.UserAgent, CStr(LookupString(163660)))
                 wClient.Headers.Add(CStr(LookupString(98054)) & AuthToken.TokenItem.token)
                 resp = CallSimpleSalonEndPoint(wClient, SSurlFull, "GET", urlParams, False)
+                wClient.Dispose()
                 Try
                     ' Any response not starting with this marker is taken as a roster list.
                     If resp.StartsWith(CStr(LookupString(652566))) = False Then

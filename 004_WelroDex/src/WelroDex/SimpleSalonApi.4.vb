@@ -32,6 +32,7 @@ Partial Public Class SimpleSalonAPI
             webClient.Headers.Add("partner-secret", SS_Partner_Token)
 
             json_string = CallSimpleSalonAuthEndPoint(webClient, SimpleSalonAPI.SS_Login_API_URI, "", jsonString, True)
+            webClient.Dispose()
 
             js = New JavaScriptSerializer
             Dim d As Object
@@ -87,6 +88,7 @@ Partial Public Class SimpleSalonAPI
             webClient.Headers.Add(HttpRequestHeader.ContentType, "application/json")
             webClient.Headers.Add(HttpRequestHeader.UserAgent, "Retail_Roster")
             json_string = CallSimpleSalonAuthEndPoint(webClient, url, "", tokenBody, True)
+            webClient.Dispose()
             js = New JavaScriptSerializer
             Dim d As Object
             Try

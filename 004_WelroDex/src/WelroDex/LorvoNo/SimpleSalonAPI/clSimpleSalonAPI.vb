@@ -64,6 +64,7 @@ RetryToken:
                 wc.Headers.Add("Authorization: Bearer " & Me.AuthToken.TokenItem.token)
 
                 Dim resp As String = CallSimpleSalonEndPoint(wc, uriCreateRecord, "POST", oModel)
+                wc.Dispose()
                 Try ' response format is same as POST error FORMAT
 
                     If resp.StartsWith("{""success") Then
@@ -158,6 +159,7 @@ RetryToken:
             wc.Headers.Add("Authorization: Bearer " & Me.AuthToken.TokenItem.token)
 
             Dim resp As String = CallSimpleSalonEndPoint(wc, uriCreateRecord, "POST", oModel)
+            wc.Dispose()
             Try ' response format is same as POST error FORMAT
 
                 If resp.StartsWith("{""success") Then
@@ -239,6 +241,7 @@ RetryToken:
                 wc.Headers.Add(Net.HttpRequestHeader.UserAgent, "WCRMProActivation")
                 wc.Headers.Add("Authorization: Bearer " & Me.AuthToken.TokenItem.token)
                 Dim resp As String = CallSimpleSalonEndPoint(wc, uriCreateRecord, "POST", oModel)
+                wc.Dispose()
                 Try ' response format is same as POST error FORMAT
                     If resp.StartsWith("{""success") Then
                         If resp.Contains("401 Unauthorised") Then
