@@ -44,7 +44,7 @@ Partial Public Class RosterStrip
                         ' Manual mobile entries are skipped. For the others the map address is
                         ' built from two string-table parts placed around GPSx and GPSy, in that
                         ' order.
-                        Process.Start(StringTable.StringTable.GetMessageText(303350) & mClockMarks(iReadOnlyClock).GPSx & StringTable.StringTable.GetMessageText(21468) & mClockMarks(iReadOnlyClock).GPSy)
+                        Process.Start(StringTable.StringTable.GetMessageText(303350) & FloatToString(mClockMarks(iReadOnlyClock).GPSx) & StringTable.StringTable.GetMessageText(21468) & FloatToString(mClockMarks(iReadOnlyClock).GPSy))
                     End If
             End Select
         Else
@@ -112,7 +112,7 @@ Partial Public Class RosterStrip
                         iMobileClock = PointIsOverMobileClockIndex(e.X, e.Y)
                         If iMobileClock <> -1 Then
                             If Not mClockMarks(iMobileClock).IsMobileManual Then
-                                Process.Start(StringTable.StringTable.GetMessageText(303350) & mClockMarks(iMobileClock).GPSx & StringTable.StringTable.GetMessageText(21468) & mClockMarks(iMobileClock).GPSy)
+                                Process.Start(StringTable.StringTable.GetMessageText(303350) & FloatToString(mClockMarks(iMobileClock).GPSx) & StringTable.StringTable.GetMessageText(21468) & FloatToString(mClockMarks(iMobileClock).GPSy))
                             End If
                         ElseIf Me.Cursor = System.Windows.Forms.Cursors.SizeWE Then
                             If (My.Computer.Keyboard.ShiftKeyDown AndAlso My.Computer.Keyboard.CtrlKeyDown) OrElse _comodFiles.GlobalSettings.Roster.EnableManualTime Then

@@ -42,7 +42,7 @@ Partial Public Class RosterStripAPIv2_0
             If My.Computer.Keyboard.CtrlKeyDown Then Exit Sub
             ' Process.Start hands the address built from GPSx and GPSy to the shell's default
             ' handler.
-            Process.Start(CStr(LookupResourceObject(303350)) & mClockMarks(index).GPSx & CStr(LookupResourceObject(21468)) & mClockMarks(index).GPSy)
+            Process.Start(CStr(LookupResourceObject(303350)) & FloatToString(mClockMarks(index).GPSx) & CStr(LookupResourceObject(21468)) & FloatToString(mClockMarks(index).GPSy))
             Exit Sub
         End If
 
@@ -112,7 +112,7 @@ Partial Public Class RosterStripAPIv2_0
             If index <> -1 Then
                 If mClockMarks(index).IsMobileManual Then Exit Sub
                 If My.Computer.Keyboard.CtrlKeyDown Then Exit Sub
-                Process.Start(CStr(LookupResourceObject(303350)) & mClockMarks(index).GPSx & CStr(LookupResourceObject(21468)) & mClockMarks(index).GPSy)
+                Process.Start(CStr(LookupResourceObject(303350)) & FloatToString(mClockMarks(index).GPSx) & CStr(LookupResourceObject(21468)) & FloatToString(mClockMarks(index).GPSy))
                 Exit Sub
             End If
 

@@ -146,12 +146,11 @@ argumentNames As Object, typeArguments As Object, copyBack As Object) As Object
     End Sub
 
     ''' <summary>
-    ''' CStr formats with the current culture, so 1.5 can come out as "1,5" on a machine using a
-    ''' comma decimal separator. Text written to files or parsed elsewhere can differ between
-    ''' machines.
+    ''' Formats with the invariant culture, so 1.5 is "1.5" on every machine; the clock map links
+    ''' built from GPS coordinates need the dot.
     ''' </summary>
     Friend Function FloatToString(number As Single) As Object
-        Return CStr(number)
+        Return number.ToString(Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Friend Sub SetTextInfoText(textInfo As Object, text As Object)
@@ -231,7 +230,7 @@ argumentNames As Object, typeArguments As Object, copyBack As Object) As Object
     End Function
 
     ''' <summary>
-    ''' The same current-culture formatting as FloatToString applies to Double values.
+    ''' CStr formats Double values with the current culture, unlike FloatToString.
     ''' </summary>
     Friend Function DoubleToString(number As Double) As Object
         Return CStr(number)
