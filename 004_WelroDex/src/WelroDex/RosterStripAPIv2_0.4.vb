@@ -95,9 +95,6 @@ Partial Public Class RosterStripAPIv2_0
         For m = 0 To ShiftRef.Splits.Count - 1
             If Not IsEmpty(ShiftRef.Splits(m)) Then
 
-                ' This flag is reset for each non-empty segment, so after the loop it reflects
-                ' only the last non-empty segment checked.
-                PersistRoleOnDeptSelect = False
                 slDept = GetDeptName(DeptIndex(m))
 
                 ' A segment is locked only when restriction applies in full: restriction is on,
