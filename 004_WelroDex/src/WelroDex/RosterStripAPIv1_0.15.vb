@@ -51,7 +51,7 @@ Partial Public Class RosterStripAPIv1_0
                     End If
 
                     If m < result Then
-                        result = m
+                        result = Math.Max(m, 0)
                     End If
                 End If
             End If
@@ -70,7 +70,7 @@ Partial Public Class RosterStripAPIv1_0
                 End If
 
                 If prevDayMove < result Then
-                    result = prevDayMove
+                    result = Math.Max(prevDayMove, 0)
                 End If
             End If
 
@@ -113,7 +113,7 @@ Partial Public Class RosterStripAPIv1_0
                     End If
 
                     If m < result Then
-                        result = m
+                        result = Math.Max(m, 0)
                     End If
                 End If
             End If
@@ -132,7 +132,7 @@ Partial Public Class RosterStripAPIv1_0
                 End If
 
                 If nextDayMove < result Then
-                    result = nextDayMove
+                    result = Math.Max(nextDayMove, 0)
                 End If
             End If
 
