@@ -64,7 +64,9 @@ Partial Public Class RosterStripAPIv1_0
         ' Periods with no boundary in mBlocks are not drawn at all.
         If BlkBounds Is Nothing Then Exit Sub
         ' FILL SPLIT
-        gr.FillRectangle(New SolidBrush(Color), x + BlkBounds.Left, y + If(NoTopBorder, 0, 1), BlkBounds.Width, Height - If(NoBottomBorder, 0, 2))
+        Using FillBrush As New SolidBrush(Color)
+            gr.FillRectangle(FillBrush, x + BlkBounds.Left, y + If(NoTopBorder, 0, 1), BlkBounds.Width, Height - If(NoBottomBorder, 0, 2))
+        End Using
         ' Outside capture the rectangle is inset one pixel and shrunk by one, because
         ' DrawRectangle paints the right and bottom edges one pixel past Width and Height.
         Bounds = New Rectangle(x + BlkBounds.Left, y + If(AppSettings.ControlHelpers.CaptureInProgress, 0, 1), BlkBounds.Width - If(AppSettings.ControlHelpers.CaptureInProgress, 0, 1), Height - If(AppSettings.ControlHelpers.CaptureInProgress, 0, 3))
@@ -88,6 +90,7 @@ Partial Public Class RosterStripAPIv1_0
         Else
             gr.DrawRectangle(LPen, Bounds)
         End If
+        If LPen IsNot Pens.Black Then LPen.Dispose()
     End Sub
 
     Private Sub DrawOTIndicatorsForSplit(ByVal gr As Graphics, ByVal Split As Integer, ByVal x As Integer, ByVal y As Integer, ByVal Bounds As clBlocks.Boundary)
@@ -107,7 +110,9 @@ Partial Public Class RosterStripAPIv1_0
                     If wid > 0 Then
                         ' Overtime fills the lower half, e.g. Height 22 puts it at y + 10 with
                         ' height 10.
-                        gr.FillRectangle(New SolidBrush(mIndicators(iEnd).Colour), x1, y + CInt((Me.Height - 2) / 2), wid, CInt((Me.Height - 2) / 2))
+                        Using OTBrush As New SolidBrush(mIndicators(iEnd).Colour)
+                            gr.FillRectangle(OTBrush, x1, y + CInt((Me.Height - 2) / 2), wid, CInt((Me.Height - 2) / 2))
+                        End Using
                     End If
                 End If
             Next
@@ -141,7 +146,9 @@ Partial Public Class RosterStripAPIv1_0
                     widthOffset = GetTimeX(oea.ToDate(mInit.ShiftDate, False)) - startOffset - 1
                     ' The holiday band sits in the upper half, e.g. Height 22 gives a band 9
                     ' pixels high at y + 2.
-                    gr.FillRectangle(New SolidBrush(Color.Maroon), startOffset, y + 2, widthOffset, CInt((Me.Height - 4) / 2))
+                    Using PHBrush As New SolidBrush(Color.Maroon)
+                        gr.FillRectangle(PHBrush, startOffset, y + 2, widthOffset, CInt((Me.Height - 4) / 2))
+                    End Using
                     IsHO = True
                 End If
             End If
