@@ -188,6 +188,7 @@ Partial Public Class RosterStripAPIv1_0
                     RaiseEvent BackupRosterStrip(Me, Nothing)
 
                 End If
+                frmRole.Dispose()
 
             Else
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me.ParentForm, "This period can not be split.", MsgBoxStyle.OkOnly, Nothing)
