@@ -159,6 +159,18 @@ Public Class AwardEngineTests
 
     ' ---- the rules ----
 
+    ''' <summary>A roster split over the start of a worked piece leaves only the piece's tail to fill.</summary>
+    <Fact>
+    Public Sub ARosterSplitOverlappingTheStartOfAWorkedPieceLeavesItsTail()
+        Dim worked As New Core.Timesheet.Split With {.StartTime = At(0, 9, 0), .EndTime = At(0, 17, 0)}
+        Dim rostered As New Core.APIIDList(Of Core.Roster.Split)
+        rostered.Add(New Core.Roster.Split With {.StartTime = At(0, 8, 0), .EndTime = At(0, 10, 0)})
+
+        Dim left = CType(Run("WelroDex.TimesheetUtilsv2_0.modAPITimesheetFillv2_0", "SubtractRosterSplits", worked, rostered), List(Of Core.Timesheet.Split))
+
+        Assert.Equal({At(0, 10, 0), At(0, 17, 0)}, {left.Single.StartTime, left.Single.EndTime})
+    End Sub
+
     <Fact>
     Public Sub StandardOvertimePastAftMinsGoesToTheNextColumnAndCountsPerDay()
         Dim gd As New Core.GarviDexSettings

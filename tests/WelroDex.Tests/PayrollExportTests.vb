@@ -77,6 +77,16 @@ Public Class PayrollExportTests
             _comodMain.enumJobSplitType.NONE, False, True, False, False, False, "", True, False, True, False, New List(Of clGarviDexSettings.clDepartment), False, New clSiteSettings.clAllowances, dir}))
     End Function
 
+    ''' <summary>A PaysOnline export as RunPayrollExport calls PerformExport, with AllocTSToDay set; the file's lines.</summary>
+    Private Shared Function AllocatedToDays(dir As String, staff As Core.StaffList, submitted As clSubmitted) As String()
+        _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PAYS_ONLINE
+        Dim item As New clSubmittedItem("", "", "Harbour Cafe", Nothing, submitted, Nothing, "harbourcafe", "Harbour Cafe", Monday, True, "", "", "", "", New Core.CustomisedAward)
+        Dim ok As Boolean
+        Call New PayrollExporter().PerformExport(Nothing, False, _comodFiles.GarviDex, Mapped("Ord", "ORD", "OT15", "OT15"), dir, New Core.PayDetails, staff, item, ok, "", "", _comodMain.enumJobSplitType.NONE, "", "", True, Monday, "", Nothing, False, True, True, False)
+        Assert.True(ok)
+        Return File.ReadAllLines(Path.Combine(dir, "Harbour Cafe_20250309.txt"))
+    End Function
+
     Private Shared Function Mapped(ParamArray pairs As String()) As clGlobalSettings.MyobSettings
         Dim m As New clGlobalSettings.MyobSettings
         m.Mappings = New List(Of clGlobalSettings.MyobSettings.clMapping)
@@ -252,17 +262,38 @@ Public Class PayrollExportTests
             Dim staff As New Core.StaffList
             staff.Items.Add(Person("1", "E100"))
             Dim sub1 = Submitted(dir, staff, 0, 0, 20, 0, 1, 20, 1, 0, 480)
-            Dim myob = Mapped("Ord", "ORD", "OT15", "OT15")
-            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PAYS_ONLINE
-            Dim item As New clSubmittedItem("", "", "Harbour Cafe", Nothing, sub1, Nothing, "harbourcafe", "Harbour Cafe", Monday, True, "", "", "", "", New Core.CustomisedAward)
-            Dim ok As Boolean
-
-            ' As RunPayrollExport calls it, with AllocTSToDay set.
-            Call New PayrollExporter().PerformExport(Nothing, False, _comodFiles.GarviDex, myob, dir, New Core.PayDetails, staff, item, ok, "", "", _comodMain.enumJobSplitType.NONE, "", "", True, Monday, "", Nothing, False, True, True, False)
-
-            Assert.True(ok)
             Assert.Equal({"Lee,Ann,ORD,,,03/03/2025,0.33,E100,,,,", "Lee,Ann,OT15,,,03/03/2025,0.34,E100,,,,", "Lee,Ann,ORD,,,04/03/2025,8,E100,,,,"},
-                         File.ReadAllLines(Path.Combine(dir, "Harbour Cafe_20250309.txt")))
+                         AllocatedToDays(dir, staff, sub1))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>A negative adjustment that the first day's hours absorb is taken off that day only.</summary>
+    <Fact>
+    Public Sub ANegativeAdjustmentIsTakenOffOnlyOnceWhenHoursAreAllocatedToDays()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 480, 1, 0, 480)
+            sub1.Rows(0).Adjustments(0) = -2
+            Assert.Equal({"Lee,Ann,ORD,,,03/03/2025,6,E100,,,,", "Lee,Ann,ORD,,,04/03/2025,8,E100,,,,"}, AllocatedToDays(dir, staff, sub1))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>A member whose termination date lies after the period keeps the wage rate the export pays.</summary>
+    <Fact>
+    Public Sub StaffLeavingAfterThePeriodKeepTheirWageRate()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            staff.Items(0).TerminationDate.Set = True
+            staff.Items(0).TerminationDate.Value = Monday.AddDays(30)
+            Assert.Equal(30.0F, Submitted(dir, staff, 0, 0, 60).GetWageRate(staff.Items(0).Code))
         Finally
             Directory.Delete(dir, True)
         End Try

@@ -135,6 +135,10 @@ Public Class RosterTests
         Dim shop = New List(Of String) From {"Shop"}
         Assert.Equal(330, WelroDex.TimesheetUtilsv2_0._Shift.modAPIShift.GetPaidSplitMinutesForDepartment(worked, shop, True))
         Assert.Equal(330, WelroDex.RosterUtilsv2_0._Shift.modAPIShift.MinutesRostered(rostered, shop, New List(Of String), True, 300, 30))
+        ' An empty role list counts splits of every role.
+        Dim sales = Shift("1", Split(0, 8, 14, "Shop", "Sales"))
+        Assert.Equal(330, WelroDex.RosterUtilsv2_0._Shift.modAPIShift.MinutesRostered(sales, "Shop", New List(Of String), True, 300, 30))
+        Assert.Equal(330, WelroDex.RosterUtilsv2_0._Shift.modAPIShift.MinutesRostered(sales, shop, New List(Of String), True, 300, 30))
     End Sub
 
     ''' <summary>Job 17: an adjustment typed against a column the member's pay group uses is kept on the timesheet.</summary>

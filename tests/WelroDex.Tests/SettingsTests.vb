@@ -138,6 +138,10 @@ Public Class SettingsTests
         Assert.Equal({"North|Casual|Ord|BASE", "South|Casual|Ord|CASUAL-S"}, back.MYOB.Mappings.Select(Function(x) x.Batch & "|" & x.PayGroup & "|" & x.ColumnName & "|" & x.MYOBPayCategory))
         Assert.Equal("EMP007", back.MYOB.EmployeeMappings.Single.MYOBEmployeeMap)
         Assert.Equal("HOLIDAY", back.MYOB.AccrualMappings.Single.MYOBAccrual)
+        ' The parallel payroll's settings take the parallel store mapping.
+        g.StoreMapping.Add(New clGlobalSettings.clStoreMapping With {.SiteName = "North", .Prefix = "D"})
+        g.ParallelStoreMapping.Add(New clGlobalSettings.clStoreMapping With {.SiteName = "North", .Prefix = "P"})
+        Assert.Equal("P", ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(g).StoreMapping.Single.Prefix)
     End Sub
 
     ''' <summary>Job 40: departments with their linked roles are saved to the API's user settings and read back in the order they were listed.</summary>

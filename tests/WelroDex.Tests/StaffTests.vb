@@ -99,6 +99,12 @@ Public Class StaffTests
 
     ' ---- rules ----
 
+    ''' <summary>The staff editor's USI check takes a suffix of 100 to 999 with a zero inside it.</summary>
+    <Fact>
+    Public Sub AUsiWhoseSuffixHasAZeroInTheMiddleIsValid()
+        Assert.True(WelroDex.PayrollUtilsv2_0.modAPIPayrollv2_0.IsValidUSI("12345678901-101", ""))
+    End Sub
+
     ''' <summary>The list read drops a department the site no longer has from the copy to change only, and a read for another store (cross-store) keeps only that store's staff.</summary>
     <Fact>
     Public Sub StaffReadDropsRetiredDepartmentsAndFiltersByStore()
