@@ -39,7 +39,7 @@ Partial Public Class RosterStrip
                         ' mInit.FirstIndex.
                         WillMove = CInt(Math.Truncate((Splits(mAction.BreakMinutes).Span.StartTime - Period.EndTime) / mInit.StartMinute) - 1)
                         If (Splits(mAction.BreakMinutes).Span.StartTime - Period.EndTime) Mod mInit.StartMinute >= mInit.FirstIndex Then WillMove += 1
-                        If WillMove < Result Then Result = WillMove
+                        If WillMove < Result Then Result = Math.Max(WillMove, 0)
                     End If
                 End If
             End If
@@ -52,7 +52,7 @@ Partial Public Class RosterStrip
                 If .EndTime <= Splits(mAction.BreakMinutes).Span.StartTime Then
                     Blocks = CInt(Math.Truncate((Splits(mAction.BreakMinutes).Span.StartTime - .EndTime) / mInit.StartMinute) - 1)
                     If (Splits(mAction.BreakMinutes).Span.StartTime - .EndTime) Mod mInit.StartMinute >= mInit.FirstIndex Then Blocks += 1
-                    If Blocks < Result Then Result = Blocks
+                    If Blocks < Result Then Result = Math.Max(Blocks, 0)
                 End If
             End With
         End If
@@ -81,7 +81,7 @@ Partial Public Class RosterStrip
                     If Period.StartTime >= Splits(mAction.BreakMinutes).Span.EndTime Then
                         WillMove = CInt(Math.Truncate((Period.StartTime - Splits(mAction.BreakMinutes).Span.EndTime) / mInit.StartMinute) - 1)
                         If (Period.StartTime - Splits(mAction.BreakMinutes).Span.EndTime) Mod mInit.StartMinute >= mInit.FirstIndex Then WillMove += 1
-                        If WillMove < Result Then Result = WillMove
+                        If WillMove < Result Then Result = Math.Max(WillMove, 0)
                     End If
                 End If
             End If
@@ -94,7 +94,7 @@ Partial Public Class RosterStrip
                 If .StartTime >= Splits(mAction.BreakMinutes).Span.EndTime Then
                     Blocks = CInt(Math.Truncate((.StartTime - Splits(mAction.BreakMinutes).Span.EndTime) / mInit.StartMinute) - 1)
                     If (.StartTime - Splits(mAction.BreakMinutes).Span.EndTime) Mod mInit.StartMinute >= mInit.FirstIndex Then Blocks += 1
-                    If Blocks < Result Then Result = Blocks
+                    If Blocks < Result Then Result = Math.Max(Blocks, 0)
                 End If
             End With
         End If
