@@ -314,14 +314,6 @@ Partial Public Class clSimpleSalonStaffMappings
     Public Function DoUpdate() As Boolean
         Dim tb As New Utils
         Dim Sql As String = ""
-        Dim SiteCodes As New List(Of String)
-
-        For n As Integer = 0 To Items.Count - 1
-            If Not SiteCodes.Contains(Items(n).Sitecode) Then
-                SiteCodes.Add(Items(n).Sitecode)
-            End If
-        Next
-        Dim SiteSel As String = tb.MakeSel(SiteCodes)
 
         For i As Integer = 0 To Items.Count - 1
             ' The loop removes every occurrence, so an ID loaded twice is not deleted by mistake.
