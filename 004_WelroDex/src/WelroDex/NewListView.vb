@@ -104,22 +104,16 @@ Namespace WelroDex
                 ' One pixel is taken off the width and height so the right and bottom edges fall
                 ' inside the client area.
                 Dim _rect As New System.Drawing.Rectangle(rect.Left, rect.Top, rect.Width - 1, rect.Height - 1)
-                Using ss As System.Drawing.Drawing2D.GraphicsPath = GetRoundedBasePath(_rect, p_roundFLag, p_radio)
+                Using ss As System.Drawing.Drawing2D.GraphicsPath = GetRoundedBasePath(_rect, p_roundFLag, p_radio), borderPen As New System.Drawing.Pen(p_color), pixelBrush As New System.Drawing.SolidBrush(p_color)
                     g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.None
-                    Using borderPen As New System.Drawing.Pen(p_color)
-                        g.DrawPath(borderPen, ss)
-                    End Using
+                    g.DrawPath(borderPen, ss)
                     If p_roundFLag = RoundedBaseOptions.LEFT_SIDE_ONLY OrElse p_roundFLag = RoundedBaseOptions.BOTH_SIDES Then
                         ' Single pixels are set near the rounded bottom corners, drawn with
                         ' smoothing off.
-                        Using pixelBrush As New System.Drawing.SolidBrush(p_color)
-                            g.FillRectangle(pixelBrush, rect.Left + 2, rect.Height - 3, 1, 1)
-                        End Using
+                        g.FillRectangle(pixelBrush, rect.Left + 2, rect.Height - 3, 1, 1)
                     End If
                     If p_roundFLag = RoundedBaseOptions.RIGHT_SIDE_ONLY OrElse p_roundFLag = RoundedBaseOptions.BOTH_SIDES Then
-                        Using pixelBrush As New System.Drawing.SolidBrush(p_color)
-                            g.FillRectangle(pixelBrush, rect.Width - 3, rect.Height - 3, 1, 1)
-                        End Using
+                        g.FillRectangle(pixelBrush, rect.Width - 3, rect.Height - 3, 1, 1)
                     End If
                 End Using
             End Using
@@ -454,15 +448,9 @@ Namespace WelroDex
             End If
             textFormat.LineAlignment = StringAlignment.Center
 
-            If modRebrand.ENABLE_REBRAND Then
-                Using textBrush As New SolidBrush(NewLook.Colours.modNewLookColours.GRID_TITLE_FG)
-                    e.Graphics.DrawString(e.Header.Text, Me._FontCustom, textBrush, e.Bounds, textFormat)
-                End Using
-            Else
-                Using textBrush As New SolidBrush(Color.Black)
-                    e.Graphics.DrawString(e.Header.Text, Me._FontCustom, textBrush, e.Bounds, textFormat)
-                End Using
-            End If
+            Using textBrush As New SolidBrush(If(modRebrand.ENABLE_REBRAND, NewLook.Colours.modNewLookColours.GRID_TITLE_FG, Color.Black))
+                e.Graphics.DrawString(e.Header.Text, Me._FontCustom, textBrush, e.Bounds, textFormat)
+            End Using
             linePen.Dispose()
             textFormat.Dispose()
         End Sub
