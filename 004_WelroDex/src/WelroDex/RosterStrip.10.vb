@@ -198,9 +198,7 @@ Partial Public Class RosterStrip
                     Width = GetTimeX(ValueEnd) - x1 - 1
 
                     ' Holidays fill the upper half, above the overtime band.
-                    Using PHBrush As New SolidBrush(Color.Maroon)
-                        gr.FillRectangle(PHBrush, x1, y + 2, Width - 1, CInt((Height - 4) / 2))
-                    End Using
+                    gr.FillRectangle(Brushes.Maroon, x1, y + 2, Width - 1, CInt((Height - 4) / 2))
 
                     PartDayPHPresent = True
                 End If

@@ -146,9 +146,7 @@ Partial Public Class RosterStripAPIv1_0
                     widthOffset = GetTimeX(oea.ToDate(mInit.ShiftDate, False)) - startOffset - 1
                     ' The holiday band sits in the upper half, e.g. Height 22 gives a band 9
                     ' pixels high at y + 2.
-                    Using PHBrush As New SolidBrush(Color.Maroon)
-                        gr.FillRectangle(PHBrush, startOffset, y + 2, widthOffset, CInt((Me.Height - 4) / 2))
-                    End Using
+                    gr.FillRectangle(Brushes.Maroon, startOffset, y + 2, widthOffset, CInt((Me.Height - 4) / 2))
                     IsHO = True
                 End If
             End If

@@ -224,9 +224,7 @@ Partial Public Class RosterStripAPIv2_0
 
             ' Public holidays fill the upper band. With a Height of 24 it starts at y + 2 and is
             ' 10 pixels high.
-            Using PHBrush As New SolidBrush(Color.Maroon)
-                gr.FillRectangle(PHBrush, XStart, y + 2, XEnd - XStart - 1, CInt((Me.Height - 4) / 2))
-            End Using
+            gr.FillRectangle(Brushes.Maroon, XStart, y + 2, XEnd - XStart - 1, CInt((Me.Height - 4) / 2))
             DrawPartDayPHSplitIndicators = True
 
         Next
