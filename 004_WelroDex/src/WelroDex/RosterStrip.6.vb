@@ -6,7 +6,7 @@ Partial Public Class RosterStrip
 
         If Depts Is Nothing Then Exit Sub
 
-        If msDeptList IsNot Nothing Then msDeptList.Clear()
+        msDeptList.Clear()
         For i As Integer = 0 To Depts.Length - 1
             msDeptList.Add(Depts(i))
         Next
