@@ -193,7 +193,7 @@ Partial Public Module modAPITimesheetFillv2_0
                                     ' is dropped and the clock-on's allowances and role still apply. A
                                     ' department of "" is let through without the department check.
                                     If useOptAllows AndAlso clockDept <> "" AndAlso Not CanClockIntoDept(StaffList, staffCode, theShift.StaffCode, clockDept, Departments) Then clockDept = ""
-                                    If clockDept = "" OrElse CanClockIntoDept(StaffList, staffCode, theShift.StaffCode, clockDept, Departments) Then
+                                    If useOptAllows OrElse clockDept = "" OrElse CanClockIntoDept(StaffList, staffCode, theShift.StaffCode, clockDept, Departments) Then
                                         ' A clocked period lying wholly outside the split leaves
                                         ' the split unchanged. It is added only if it has positive
                                         ' length and differs from the last split.
