@@ -216,12 +216,8 @@ Namespace WelroDex
                     If Column < Col2 Then line = line + vbTab
                 Next
                 ' Rows after the first are preceded by a newline.
-                If bFirstLine Then
-                    totallines = totallines & line
-                    bFirstLine = False
-                Else
-                    totallines = totallines & vbNewLine & line
-                End If
+                totallines = totallines & If(bFirstLine, "", vbNewLine) & line
+                bFirstLine = False
             Next
 
             'Just before we return the data, insert the headers
