@@ -22,7 +22,7 @@ Partial Public Class Utils
         Try
 
             If TypeOf sender Is Form AndAlso TypeOf sender.Parent Is TabPage Then
-                sender.Parent.Close()
+                sender.Parent.Dispose()
             End If
 
             If TypeOf sender Is Form AndAlso TypeOf sender.Parent Is C1DockingTabPage Then
@@ -71,7 +71,9 @@ Partial Public Class Utils
         Try
             Dim addRes As Stream = File.OpenRead(Filename)
             Try
-                GetImage = Image.FromStream(addRes)
+                Using img As Image = Image.FromStream(addRes)
+                    GetImage = New Bitmap(img)
+                End Using
             Finally
                 If addRes IsNot Nothing Then
                     addRes.Dispose()
@@ -199,7 +201,7 @@ Partial Public Class Utils
     Sub OpenDefFile(ByVal fname As String)
 
         Dim success As Integer
-        success = ShellExecute(0, "open", fname, "", "", 0)
+        success = ShellExecute(0, "open", fname, "", "", 1)
 
     End Sub
 
@@ -343,7 +345,7 @@ TryAgain:
             ' level.
             If Subdirs And (i.Attributes And FileAttributes.Directory) = FileAttributes.Directory And Not ((i.Attributes And FileAttributes.Hidden) = FileAttributes.Hidden) Then
                 AllFiles.AddRange(GetAllfiles(i.FullName & "\" & spath, Subdirs))
-            ElseIf (i.Attributes And FileAttributes.Hidden) <> FileAttributes.Hidden Then
+            ElseIf (i.Attributes And FileAttributes.Hidden) <> FileAttributes.Hidden And (i.Attributes And FileAttributes.Directory) <> FileAttributes.Directory Then
                 Console.WriteLine(i.FullName)
                 ' Matching ignores case. A file is kept if its full path matches the pattern or
                 ' ends with it.
