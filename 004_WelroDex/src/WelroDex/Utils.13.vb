@@ -193,14 +193,14 @@ Partial Public Class Utils
         ' DateDiff counts whole minute boundaries, so under a minute of work gives 0 and falls
         ' through to the fixed guess below.
         elapsed = DateDiff(DateInterval.Minute, StartTime, Now)
-        If elapsed > 0 Then
+        If elapsed > 0 AndAlso Done > 0 Then
             pct = elapsed / Done
             remaining = CLng((Todo - Done) * pct)
             Return DateAdd(DateInterval.Minute, remaining, Now())
         End If
 
-        ' With no measurable elapsed time there is no rate to extrapolate, so a flat 100 minutes
-        ' from now is returned.
+        ' With no measurable elapsed time, or nothing done yet, there is no rate to extrapolate,
+        ' so a flat 100 minutes from now is returned.
         Return DateAdd(DateInterval.Minute, 100, Now())
     End Function
 
