@@ -22,8 +22,8 @@ Partial Public Class Utils
         colNew = NewColumn
         If colNew IsNot Nothing Then
             If NewColumn.Equals(colNew) Then
-                ' A clicked column with no Tag throws here.
-                If colNew.Tag.Equals("Asc") Then
+                ' A clicked column with no Tag sorts ascending.
+                If SortOrder.Ascending.ToString.Equals(colNew.Tag) Then
                     sort = SortOrder.Descending
                 Else
                     sort = SortOrder.Ascending
@@ -58,7 +58,7 @@ Partial Public Class Utils
                 Col = Val(StrField(LvcHeader.Text, ":", 1))
 
                 oldCol = StrField(LvcHeader.Text, ":", 2)
-                If oldCol = SortOrder.Ascending.ToString Then
+                If oldCol = SortOrder.Ascending.ToString AndAlso Col = e.Column Then
                     oldCol = SortOrder.Descending.ToString
                     newSortOrder = SortOrder.Descending
                 Else
