@@ -9,19 +9,20 @@ Partial Public Class Utils
     ''' </summary>
     Sub LoadListViewSubTotal(ParentForm As System.Windows.Forms.Form, LVControl As ListView, Sql As String, dbCon As SqlConnection, Optional ViewType As View = View.Details, Optional TotalColumns As List(Of String) = Nothing, Optional Group As List(Of String) = Nothing)
 
-        Dim SubTtl(0) As Double
+        Dim SubTtl(0, 0) As Double
         Dim GrandTotal(0) As Double
         Dim DataOK As Boolean = False
         Dim Data As DataTable = Nothing
         Dim Result As DataTable = Nothing
         Try
-            ' If the query fails, Data stays Nothing and the later loop fails inside the second
-            ' Try, so the error is shown as a message.
+            ' If the query fails, GetDataSet shows its error and returns Nothing, and nothing is
+            ' loaded.
             Data = GetDataSet(ParentForm, Sql, dbCon, False).Tables(0)
             DataOK = True
             Dim f As Integer = Data.Columns.Count
         Catch ex As Exception
             DataOK = False
+            Exit Sub
         End Try
         ' Callers must pass TotalColumns and Group; both are read without a Nothing check.
         Dim cnt3 As Integer = TotalColumns.Count - 1
@@ -58,7 +59,7 @@ Partial Public Class Utils
             Next
 
             ' ReDim makes Count + 1 zeroed slots; only indexes 0 to Count - 1 are used.
-            ReDim SubTtl(TotalColumns.Count)
+            ReDim SubTtl(Group.Count, TotalColumns.Count)
             ReDim GrandTotal(TotalColumns.Count)
             Dim SubLV As New ListView
             Dim BreakVar As String = ""
@@ -84,7 +85,7 @@ Partial Public Class Utils
                                 dr(col) = SubBreakKey
                                 Dim i1 As Integer
                                 For i1 = 0 To TotalColumns.Count - 1
-                                    dr(TotalColumns(i1)) = SubTtl(i1)
+                                    dr(TotalColumns(i1)) = SubTtl(l2 + 1, i1)
                                 Next
                                 Result.Rows.Add(dr)
                             End If
@@ -94,18 +95,18 @@ Partial Public Class Utils
                             dr2(col2) = SubBreakKey
                             Dim i2 As Integer
                             For i2 = 0 To TotalColumns.Count - 1
-                                dr2(TotalColumns(i2)) = SubTtl(i2)
+                                dr2(TotalColumns(i2)) = SubTtl(l2, i2)
                             Next
                             Result.Rows.Add(dr2)
-                            ' Totals reset only when the first group column changes, so inner
-                            ' subtotal rows carry amounts accumulated since that change.
-                            If l2 = 0 Then
-                                ReDim SubTtl(TotalColumns.Count)
+                            ' Totals reset for this group column and every inner one, so each
+                            ' subtotal row carries only the amounts of its own group.
+                            Dim lvlReset As Integer
+                            For lvlReset = l2 To Group.Count - 1
                                 Dim subInit As Integer
-                                For subInit = 0 To SubTtl.Length - 1
-                                    SubTtl(subInit) = 0
+                                For subInit = 0 To TotalColumns.Count - 1
+                                    SubTtl(lvlReset, subInit) = 0
                                 Next
-                            End If
+                            Next
                         End If
                     Next
                 End If
@@ -121,7 +122,10 @@ Partial Public Class Utils
                     Else
                         temp1 = CDbl(LvRow(TotalColumns(subt)))
                     End If
-                    SubTtl(subt) += temp1
+                    Dim lvlAdd As Integer
+                    For lvlAdd = 0 To Group.Count - 1
+                        SubTtl(lvlAdd, subt) += temp1
+                    Next
                     GrandTotal(subt) += temp1
                 Next
                 Dim DataRow As DataRow = Result.NewRow
@@ -136,7 +140,7 @@ Partial Public Class Utils
             Dim SubBreakKey2 As String = ""
             Dim BreakArray() As String = Split(BreakVar, "~")
             Dim NewBreakArrayPrompt() As String = Split(BreakVar, "~")
-            ' After the last row, every level is closed from innermost outwards, all with the same
+            ' After the last row, every level is closed from innermost outwards, each with its own
             ' running totals.
             For i = BreakArray.Length - 1 To 0 Step -1
                 Dim dr As DataRow = Result.NewRow
@@ -146,19 +150,24 @@ Partial Public Class Utils
 
                 Dim i1 As Integer
                 For i1 = 0 To TotalColumns.Count - 1
-                    dr(TotalColumns(i1)) = SubTtl(i1)
+                    dr(TotalColumns(i1)) = SubTtl(i, i1)
                 Next
                 Result.Rows.Add(dr)
             Next
 
             Dim GrandDrRow As DataRow = Result.NewRow
-            ' The label always goes in the first column, whatever that column holds.
-            GrandDrRow(0) = "GRAND TOTAL"
+            ' The label goes in the first text column.
+            For Each LabelCol As DataColumn In Result.Columns
+                If LabelCol.DataType Is GetType(String) Then
+                    GrandDrRow(LabelCol) = "GRAND TOTAL"
+                    Exit For
+                End If
+            Next
             For i = 0 To TotalColumns.Count - 1
                 GrandDrRow(TotalColumns(i)) = GrandTotal(i)
             Next
             Result.Rows.Add(GrandDrRow)
-            LoadListView(ParentForm, LVControl, Result, View.Details)
+            LoadListView(ParentForm, LVControl, Result, ViewType)
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(ParentForm, ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
