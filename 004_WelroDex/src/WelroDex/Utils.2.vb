@@ -151,7 +151,7 @@ Partial Public Class Utils
 		Dim bytes() As Byte
 		XmlObj.Serialize(Str, ObjectToWrite)
 		bytes = Str.ToArray()
-		Return Encoding.ASCII.GetString(bytes)
+		Return New StreamReader(New MemoryStream(bytes), Encoding.UTF8, True).ReadToEnd()
 	End Function
 	Public Sub PrintWLGridCtl(ByVal WLGrid As uctGrid, ByVal title As String, Optional ByVal LandScape As Boolean = True, Optional ByVal FromPage As Integer = 1, Optional ByVal ToPage As Integer = 9999, Optional ByVal NoPreview As Boolean = False)
 		Dim C1G As New C1.Win.C1FlexGrid.C1FlexGrid
