@@ -84,7 +84,7 @@ Partial Public Class Utils
                 If FormatString <> "" Then
                     FieldValue = Format(rscol, FormatString)
                 Else
-                    FieldValue = Format(rscol, "YYYY-MM-DD")
+                    FieldValue = Format(rscol, "yyyy-MM-dd")
                 End If
             ElseIf SqlDataType Is GetType(Byte) Then
                 If FormatString = "" Then
@@ -242,17 +242,20 @@ Partial Public Class Utils
             sqlcmd.Connection = CType(DBCon, SqlConnection)
             ' ExecuteReader needs the connection already open; this method never opens it.
             SqlRst = sqlcmd.ExecuteReader
-            If SqlRst.HasRows Then
-                SqlRst.Read()
-                If IsDBNull(SqlRst(0)) Then
-                    GetValue = ""
+            Try
+                If SqlRst.HasRows Then
+                    SqlRst.Read()
+                    If IsDBNull(SqlRst(0)) Then
+                        GetValue = ""
+                    Else
+                        GetValue = CStr(SqlRst(0))
+                    End If
                 Else
-                    GetValue = CStr(SqlRst(0))
+                    GetValue = Nothing
                 End If
-            Else
-                GetValue = Nothing
-            End If
-            SqlRst.Close()
+            Finally
+                SqlRst.Close()
+            End Try
         ElseIf TypeOf DBCon Is OleDb.OleDbConnection Then
             Dim olecmd As OleDb.OleDbCommand = New OleDb.OleDbCommand
             olecmd.CommandText = sql
