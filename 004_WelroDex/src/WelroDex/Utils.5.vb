@@ -192,7 +192,9 @@ Partial Public Class Utils
             fnt = Parent.Font()
             ' Text is measured within the client area, so text wider than the control wraps and
             ' the height grows. GenericTypographic leaves out the default padding.
-            rslt = Parent.CreateGraphics().MeasureString(Txt, fnt, Parent.ClientRectangle.Size, StringFormat.GenericTypographic, 0, 0)
+            Using g As Graphics = Parent.CreateGraphics()
+                rslt = g.MeasureString(Txt, fnt, Parent.ClientRectangle.Size, StringFormat.GenericTypographic, 0, 0)
+            End Using
 
             ' Single to Integer rounds to the nearest whole number rather than truncating.
             szrslt.Width = rslt.Width
