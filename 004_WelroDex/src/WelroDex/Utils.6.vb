@@ -24,13 +24,13 @@ Partial Public Class Utils
         If X.Hours >= 1 Then
             R = Replace(R, "XHoursX", X.Hours)
         Else
-            R = Mid(R, InStr(R, "Hours") + 6)
+            R = If(X.Days >= 1, Left(R, Math.Max(InStr(R, "XHoursX") - 1, 0)), "") & Mid(R, InStr(R, "Hours") + 6)
         End If
 
         If X.Minutes >= 1 Then
             R = Replace(R, "XMinutesX", X.Minutes)
         Else
-            R = Mid(R, InStr(R, "Minutes") + 5)
+            R = Mid(R, InStr(R, "Minutes") + 8)
         End If
 
         ' Seconds are filled in even when zero.
@@ -50,37 +50,40 @@ Partial Public Class Utils
             Comm.Connection = DbCon
             Comm.CommandText = Sql
             Dim R As SqlDataReader = Comm.ExecuteReader
-            Dim I As Integer
-            Dim OG As String
-            Dim LstCt As Integer
+            Try
+                Dim I As Integer
+                Dim OG As String
+                Dim LstCt As Integer
 
-            CombBox.Items.Clear()
+                CombBox.Items.Clear()
 
-            Do While R.Read = True
-                OG = ""
-                LstCt = R.FieldCount - 1
+                Do While R.Read = True
+                    OG = ""
+                    LstCt = R.FieldCount - 1
 
-                ' Builds first, then text 5448 and second, then ".third" and so on. Null columns
-                ' are skipped, and a null first column still adds an empty item.
-                For I = 0 To LstCt
-                    If Not IsDBNull(R(I)) Then
-                        If I = 0 Then
-                            OG = R(I)
-                        ElseIf I = 1 And OG <> "" Then
-                            OG = (OG & GetStringById(5448)) + R(I)
-                        ElseIf OG <> "" Then
-                            OG = (OG & ".") + R(I)
+                    ' Builds first, then text 5448 and second, then ".third" and so on. Null columns
+                    ' are skipped, and a null first column still adds an empty item.
+                    For I = 0 To LstCt
+                        If Not IsDBNull(R(I)) Then
+                            If I = 0 Then
+                                OG = R(I)
+                            ElseIf I = 1 And OG <> "" Then
+                                OG = (OG & GetStringById(5448)) + R(I)
+                            ElseIf OG <> "" Then
+                                OG = (OG & ".") + R(I)
+                            End If
                         End If
-                    End If
-                Next I
+                    Next I
 
-                CombBox.Items.Add(OG)
-            Loop
+                    CombBox.Items.Add(OG)
+                Loop
 
-            R.Close()
-            R = Nothing
-            Comm.Dispose()
-            Comm = Nothing
+            Finally
+                R.Close()
+                R = Nothing
+                Comm.Dispose()
+                Comm = Nothing
+            End Try
 
         Catch ex As Exception
             Global.MessageDialogs.MessageBoxCompat.ShowMessage(ParentForm, ex.Message & " Caught error in LoadCheckedListBox - Unable to load requested List Items for " & CombBox.Name & " / " & Sql, MsgBoxStyle.OkOnly, Nothing)
