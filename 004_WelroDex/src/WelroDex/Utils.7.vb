@@ -14,28 +14,31 @@ Partial Public Class Utils
                 CmdSql.Connection = DbCon
                 CmdSql.CommandText = Sql
                 SqlRdr = CmdSql.ExecuteReader
-                If ClearList Then CombBox.Items.Clear()
-                Do Until SqlRdr.Read = False
-                    ColValue = ""
-                    For CCount = 0 To SqlRdr.FieldCount - 1
-                        If Not IsDBNull(SqlRdr(CCount)) Then
-                            If CCount = 0 Then
-                                ' If column zero is null, ColValue stays empty and the later
-                                ' columns are skipped, so an empty item is added.
-                                ColValue = SqlRdr(CCount)
-                            ElseIf CCount = 1 And ColValue <> "" Then
-                                ColValue = ColValue + vbTab + SqlRdr(CCount)
-                            ElseIf ColValue <> "" Then
-                                ColValue = ColValue + vbTab + SqlRdr(CCount)
+                Try
+                    If ClearList Then CombBox.Items.Clear()
+                    Do Until SqlRdr.Read = False
+                        ColValue = ""
+                        For CCount = 0 To SqlRdr.FieldCount - 1
+                            If Not IsDBNull(SqlRdr(CCount)) Then
+                                If CCount = 0 Then
+                                    ' If column zero is null, ColValue stays empty and the later
+                                    ' columns are skipped, so an empty item is added.
+                                    ColValue = SqlRdr(CCount)
+                                ElseIf CCount = 1 And ColValue <> "" Then
+                                    ColValue = ColValue + vbTab + SqlRdr(CCount)
+                                ElseIf ColValue <> "" Then
+                                    ColValue = ColValue + vbTab + SqlRdr(CCount)
+                                End If
                             End If
-                        End If
-                    Next
-                    CombBox.Items.Add(ColValue)
-                Loop
-                SqlRdr.Close()
-                SqlRdr = Nothing
-                CmdSql.Dispose()
-                CmdSql = Nothing
+                        Next
+                        CombBox.Items.Add(ColValue)
+                    Loop
+                Finally
+                    SqlRdr.Close()
+                    SqlRdr = Nothing
+                    CmdSql.Dispose()
+                    CmdSql = Nothing
+                End Try
             End If
         Catch excp As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(ParentForm, excp.Message + vbCrLf + CombBox.name + " SQL: " + Sql, MsgBoxStyle.OkOnly, Nothing)
@@ -68,7 +71,7 @@ Partial Public Class Utils
                     ' is matched, then column one is used to find the list index.
                     Dr = DBTable.Select(Col & " = '" & EscapeSql(Item) & "'")
                     If Dr.Length > 0 Then
-                        ItemCode = Dr(0).Item(1)
+                        ItemCode = Dr(0).Item(Math.Min(1, DBTable.Columns.Count - 1))
                         CC = FindComboItemIndex(CombBox, ItemCode)
                         CombBox.SelectedIndex = CC
                     Else
@@ -177,6 +180,7 @@ Partial Public Class Utils
             SingleLine = SingleLine & CheckChar
         Next
         If SingleLine <> "" Then ReturnItem(ItemCount) = SingleLine
+        TextItem.Dispose()
         Return ReturnItem
     End Function
 End Class
