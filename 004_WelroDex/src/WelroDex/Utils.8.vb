@@ -29,13 +29,15 @@ Partial Public Class Utils
         If Asc(e.KeyChar) <> 8 Then
             e.Handled = True
             sl = sender
-            s += e.KeyChar
+            s = sl.Text.Substring(0, sl.SelectionStart) + e.KeyChar
 
-            ' s starts empty on every call, so only an item whose whole text equals the single key
-            ' just pressed is selected.
-            lX = sl.FindStringExact(s)
+            ' s is the text typed so far plus the key just pressed; the first item starting with it
+            ' is selected and the rest of its text is highlighted.
+            lX = sl.FindString(s)
             If lX > -1 Then
                 sl.SelectedIndex = lX
+                sl.SelectionStart = s.Length
+                sl.SelectionLength = sl.Text.Length - s.Length
             Else
                 Beep()
                 e.Handled = True
@@ -195,7 +197,7 @@ Partial Public Class Utils
             ' A name in ShowColumns that the table lacks makes the lookup return Nothing, and
             ' reading ColumnName then throws.
             ColHeadder = DT.Columns(ShowColumns(col)).ColumnName.ToUpper
-            If ShowColumns.Contains(ColHeadder) Then
+            If ShowColumns.Contains(ColHeadder, StringComparer.OrdinalIgnoreCase) Then
                 retstring = retstring & "<TD>" & DT.Columns(ShowColumns(col)).ColumnName & "</TD>"
             End If
 
