@@ -47,7 +47,7 @@ Partial Public Class Utils
             ' prefix "name.", adds to ListofColumns.
             If f.FieldType.IsGenericType AndAlso f.FieldType.GetGenericTypeDefinition() Is GetType(List(Of )) Then
                 ' it is a List
-                MakeListOfColumns(f, ListofColumns, n & ".")
+                AddElementColumns(f.GetValue(ThisObject), ListofColumns, n & ".")
             Else
                 ListofColumns.add(n_value)
                 Dcis.Add(n)
@@ -63,16 +63,16 @@ Partial Public Class Utils
         If ListofColumns Is Nothing Then
             ListofColumns = New List(Of clDtColInfo)
         End If
-        ' This Static list lives on for the Utils instance, so names from every call pile up,
-        ' duplicates included.
-        Static ColumnNames As New List(Of String)
+        ' This list is made new on each call, so only the names from this call are returned.
+        Dim ColumnNames As New List(Of String)
 
         ' Any exception is swallowed, and whatever names were gathered before it are returned.
         Try
 
             If ThisObject.GetType.BaseType.IsGenericType AndAlso ThisObject.GetType.BaseType.GetGenericTypeDefinition() Is GetType(List(Of )) Then
                 ' it is a List 
-                MakeListOfColumns(ThisObject(0), ListofColumns, PrePendString)
+                ColumnNames.AddRange(MakeListOfColumns(ThisObject(0), ListofColumns, PrePendString))
+                Return ColumnNames
             End If
 
             Dim Props() As PropertyInfo = ThisObject.GetType.GetProperties(BindingFlags.Instance Or BindingFlags.Public)
@@ -89,11 +89,11 @@ Partial Public Class Utils
                     If p.PropertyType.IsGenericType AndAlso p.PropertyType.GetGenericTypeDefinition() Is GetType(List(Of )) Then
                         ' it is a List 
                         ListofColumns.add(n_value)
-                        MakeListOfColumns(p, ListofColumns, n & ".")
+                        AddElementColumns(p.GetValue(ThisObject, Nothing), ListofColumns, n & ".")
                     ElseIf p.PropertyType.IsArray Then
                         ' it is an array 
                         ListofColumns.add(n_value)
-                        MakeListOfColumns(p, ListofColumns, n & ".")
+                        AddElementColumns(p.GetValue(ThisObject, Nothing), ListofColumns, n & ".")
                     Else
                         ListofColumns.add(n_value)
                     End If
@@ -108,11 +108,11 @@ Partial Public Class Utils
                 If f.FieldType.IsGenericType AndAlso f.FieldType.GetGenericTypeDefinition() Is GetType(List(Of )) Then
                     ' it is a List     
                     ListofColumns.add(n_value)
-                    MakeListOfColumns(f, ListofColumns, n & ".")
+                    AddElementColumns(f.GetValue(ThisObject), ListofColumns, n & ".")
                 ElseIf f.FieldType.IsArray Then
                     ' it is an array     
                     ListofColumns.add(n_value)
-                    MakeListOfColumns(f, ListofColumns, n & ".")
+                    AddElementColumns(f.GetValue(ThisObject), ListofColumns, n & ".")
 
                 Else
                     ListofColumns.add(n_value)
@@ -126,6 +126,12 @@ Partial Public Class Utils
 
         Return ColumnNames
     End Function
+    Private Sub AddElementColumns(Value As Object, ListofColumns As Object, PrependString As String)
+        Dim items As IList = TryCast(Value, IList)
+        If items IsNot Nothing AndAlso items.Count > 0 AndAlso items(0) IsNot Nothing Then
+            MakeListOfColumns(items(0), ListofColumns, PrependString)
+        End If
+    End Sub
     Public Function MakeSel(FromList As List(Of String)) As String
         Dim strSQL As String = ""
         Dim first As Boolean = True
@@ -189,14 +195,14 @@ Partial Public Class Utils
     ''' OutputTable must already have a column "TableName.ColumnName" for every column met, or
     ''' setting the item throws.
     ''' </summary>
-    Private Function CopyRowsWithChildren(OutputTable As DataTable, ChildTables As DataTable) As List(Of DataRow)
+    Private Function CopyRowsWithChildren(OutputTable As DataTable, ChildTables As DataTable, Optional Rows As IEnumerable = Nothing) As List(Of DataRow)
         Dim Oitems As New List(Of DataRow)
         With ChildTables
-            For i As Integer = 0 To .Rows.Count - 1
+            For Each Row As DataRow In If(Rows, .Rows)
                 Dim oitem As DataRow = OutputTable.NewRow
                 For v As Integer = 0 To .Columns.Count - 1
                     Dim colName As String = .TableName & "." & .Columns(v).ColumnName
-                    oitem.Item(colName) = .Rows(i).Item(v)
+                    oitem.Item(colName) = Row.Item(v)
                 Next
                 OutputTable.Rows.Add(oitem)
                 ' Only the first child relation and its first column are followed.
@@ -206,11 +212,7 @@ Partial Public Class Utils
                     Dim o As Object = oitem.Item(colName)
                     ' Single quotes are doubled so the value stays one filter literal.
                     Dim filter As String = relCol & "='" & o.ToString.Replace("'", "''") & "'"
-                    .ChildRelations(0).ChildTable.Select(filter).CopyToDataTable()
-                    ' A table with child relations must also have a parent relation, or this
-                    ' throws.
-                    Dim ParentRelationCol As String = .ParentRelations(0).ChildColumns(0).ColumnName
-                    CopyRowsWithChildren(OutputTable, .ChildRelations(0).ChildTable)
+                    CopyRowsWithChildren(OutputTable, .ChildRelations(0).ChildTable, .ChildRelations(0).ChildTable.Select(filter))
                 End If
             Next
         End With
