@@ -54,7 +54,7 @@ Partial Public Class Utils
     ) As Integer
 
     Public Declare Sub Sleep Lib "kernel32" ( _
-    ByVal dwMilliseconds As Long _
+    ByVal dwMilliseconds As Integer _
     )
 
     Private Declare Function SHFileOperationA Lib "shell32.dll" ( _
@@ -131,7 +131,7 @@ Partial Public Class Utils
                 ' Each span from the start delimiter through the first end delimiter after it
                 ' becomes one space: "a[b]c" with "[" and "]" gives "a c". A start delimiter with
                 ' no end after it stops the loop and leaves that tail as is.
-                mStr = Mid(mStr, 1, SP_Pos - 1) & " " & Mid(mStr, EP_Pos + 1)
+                mStr = Mid(mStr, 1, SP_Pos - 1) & " " & Mid(mStr, EP_Pos + Len(EndDelim))
             Else
                 Exit Do
             End If
