@@ -155,6 +155,9 @@ Partial Public Module modXero
                                 MessageBox.Show(Form, ValidRoster)
                             End If
 
+                            Form.Enabled = True
+                            Form.UseWaitCursor = False
+
                             Return False
                         End If
 
@@ -165,6 +168,9 @@ Partial Public Module modXero
                     Else
                         If Not GetTrackingCategoryAndPayItemDetails(Form, PayrollFormat, Store, UserID, Password, Mappings.UseManualXeroAuth, Mappings.UseFullManualXeroAuth, strCompanyFile, True, outTrackCats, New List(Of clsPayCat), ValidRoster) Then
                             MessageBox.Show(Form, ValidRoster)
+
+                            Form.Enabled = True
+                            Form.UseWaitCursor = False
 
                             Return False
                         End If
