@@ -54,8 +54,7 @@ Partial Public Module modXero
             End If
 
             If (UseManualWebAuth <> LastUseManualWebAuth OrElse Not UseManualWebAuth) AndAlso
-               (UseFullManualWebAuth <> LastUseFullManualWebAuth OrElse Not UseFullManualWebAuth) AndAlso
-               DefaultOrgName_RequiredIfMultipleOrgs <> LastDefaultOrgName Then
+               (UseFullManualWebAuth <> LastUseFullManualWebAuth OrElse Not UseFullManualWebAuth) Then
 
                 ' Any change to the credentials, auth mode or default org clears the access token
                 ' and sets its expiry to now, which forces a fresh login.
