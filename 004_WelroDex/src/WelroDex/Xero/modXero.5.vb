@@ -104,7 +104,7 @@ Namespace WelroDex.Xero
                             PreviousRefreshToken = RefreshToken
                             ' Same guard for the refresh token: stop unless it or the access token
                             ' changed.
-                            If Not IsFormReady(Form) OrElse (AccessToken = PreviousAccessToken AndAlso RefreshToken = PreviousRefreshToken) Then
+                            If Not EnsureXeroAuthorised(Form) OrElse (AccessToken = PreviousAccessToken AndAlso RefreshToken = PreviousRefreshToken) Then
                                 If Form IsNot Nothing Then
                                     Form.UseWaitCursor = False
                                     Form.Enabled = True
