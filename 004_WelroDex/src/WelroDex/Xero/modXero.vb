@@ -230,9 +230,7 @@ Partial Public Module modXero
         End If
         strJSON &= StringTable.StringTable.GetMessageText(13352)
 
-        ' The post uses the payroll format parsed from the string table, not the PayrollFormat
-        ' argument. PayrollFormat only affects the fund load above.
-        Dim blnSuccess As Boolean = PostAPIMessage(Form, CType(CInt(StringTable.StringTable.GetMessageText(176882)), modEnums.enmPayrollFormat), StringTable.StringTable.GetMessageText(33694) & strJSON & StringTable.StringTable.GetMessageText(27660), CStr(False), CBool(strResponse), strError, CStr(False), ReenableFormOnSuccess, True)
+        Dim blnSuccess As Boolean = PostAPIMessage(Form, PayrollFormat, StringTable.StringTable.GetMessageText(176882), StringTable.StringTable.GetMessageText(33694) & strJSON & StringTable.StringTable.GetMessageText(27660), False, strResponse, strError, False, ReenableFormOnSuccess)
         ' A failed post is shown to the user with the reason in strError.
         If Not blnSuccess Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Form, strError, MsgBoxStyle.OkOnly, Nothing)
