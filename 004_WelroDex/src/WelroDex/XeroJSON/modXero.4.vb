@@ -83,7 +83,7 @@ Partial Public Module modXero
             If oBrowser.Url.ToString.Contains("?oauth_verifier=") Then
                 ' This needs "&org=" after the verifier in the URL, or IndexOf returns -1 and
                 ' Substring throws.
-                CachedAccessToken = oBrowser.Url.ToString.Substring(oBrowser.Url.ToString.IndexOf("?oauth_verifier=") + 15, oBrowser.Url.ToString.IndexOf("&org=") - oBrowser.Url.ToString.IndexOf("?oauth_verifier=") - 15)
+                CachedAccessToken = oBrowser.Url.ToString.Substring(oBrowser.Url.ToString.IndexOf("?oauth_verifier=") + 16, oBrowser.Url.ToString.IndexOf("&org=") - oBrowser.Url.ToString.IndexOf("?oauth_verifier=") - 16)
             End If
         End If
     End Sub
