@@ -178,6 +178,8 @@ Partial Module modXero
                             LeaveBalance = leaveBalancesNZ.leaveBalances(y)
                             BasicAccrual = New BasicAccrual()
 
+                            If Not LeaveBalance.balance.HasValue Then Continue For
+
                             BasicAccrual.AccrualName = LeaveBalance.name
                             BasicAccrual.AccrualHours = LeaveBalance.balance.Value
 
