@@ -71,8 +71,7 @@ Namespace WelroDex.XeroJSON
                 'Get the Pay calendar ID for the posting
                 CalendarJSON = ""
                 PayrollCalendarID = ""
-                ' If this request fails, PayrollCalendarID stays empty, and the existing-timesheet
-                ' lookup below is skipped.
+                ' If this request fails, the posting stops with outError set.
                 If GetAPIResponse(Form, PayrollFormat, GetString(298926), CalendarJSON, GetString(298960), "", False, outError, False, False) Then
                     'Deserialise the returned JSON string
                     PayCalendars = JSONUtils.JSON_Deserialise(Of TimesheetsNZ)(CalendarJSON)
@@ -112,6 +111,8 @@ Namespace WelroDex.XeroJSON
                         ' payRunCalendars list.
                         PayrollCalendarID = JSONUtils.JSON_Deserialise(Of TimesheetsNZ)(CalendarReturnJSON).PayRunCalendar.payrollCalendarID
                     End If
+                Else
+                    Return False
                 End If
 
                 ' One flag covers both existing timesheets and existing leave, so the user is
@@ -266,7 +267,7 @@ Namespace WelroDex.XeroJSON
                 For eb As Integer = 0 To mEmps.Count - 1
                     EmploymentJSON = ""
                     ' The full employee list is requested again for each mapped employee. A failed
-                    ' request skips that employee without stopping the run.
+                    ' request stops the run.
                     If GetAPIResponse(Form, PayrollFormat, GetString(176860), EmploymentJSON, GetString(176882), "", False, outError, False, False) Then
                         XeroEmployees = JSONUtils.JSON_Deserialise(Of EmployeesNZ)(EmploymentJSON)
                         For xe As Integer = 0 To XeroEmployees.employees.Count - 1
@@ -294,6 +295,8 @@ Namespace WelroDex.XeroJSON
                                 Exit For
                             End If
                         Next
+                    Else
+                        Return False
                     End If
                 Next
 
