@@ -37,10 +37,10 @@ Namespace WelroDex.XeroJSON
 
                     FinalUrlPost = " oauth_consumer_key=" & consumer_key & ""
 
-                    FinalUrlPost = FinalUrlPost & consumer_key _
+                    FinalUrlPost = FinalUrlPost _
         & ", oauth_signature_method=RSA-SHA1" _
         & ", oauth_timestamp=" & timeNow.ToString("yyyy-MM-dd\THH:mm:ss") _
-        & "&oauth_version=1.0"
+        & ", oauth_version=1.0"
 
                     Return FinalUrlPost
             End Select
