@@ -84,7 +84,7 @@ Namespace WelroDex.XeroJSON
                     Return
                 End If
 
-                If Not (UseManualWebAuth = SavedUseManualWebAuth AndAlso UseManualWebAuth) AndAlso Not (UseFullManualWebAuth = SavedUseFullManualWebAuth AndAlso UseFullManualWebAuth) AndAlso DefaultOrgName_RequiredIfMultipleOrgs <> SavedOrgName Then
+                If Not (UseManualWebAuth = SavedUseManualWebAuth AndAlso UseManualWebAuth) AndAlso Not (UseFullManualWebAuth = SavedUseFullManualWebAuth AndAlso UseFullManualWebAuth) Then
 
                     ' Any changed detail clears the token and sets its expiry to now, so the next
                     ' request gets a new token and the country edition is checked again.
