@@ -367,6 +367,16 @@ StartProcess:
         For i = 0 To LockedForms.Count - 1
             ' A form that is already locked keeps its first progress bar and cancel button names.
             If LockedForms(i).Handle = Form.Handle Then
+                ' The cancel handler is hooked again for this run, since each run unhooks it at the end.
+                If Not NameOfCancelButtonControl = "" Then
+                    With LockedForms(i)
+                        For n = 0 To .Controls.Count - 1
+                            If .Controls(n).ControlName = NameOfCancelButtonControl Then
+                                .Controls(n).Control.GetType().GetEvent(StringTable.StringTable.GetMessageText(254854)).AddEventHandler(.Controls(n).Control, New EventHandler(AddressOf CancelButton_Click))
+                            End If
+                        Next
+                    End With
+                End If
                 Exit Sub
             End If
         Next
@@ -525,7 +535,7 @@ StartProcess:
                 Dim Form As Object = Nothing
                 Dim i As Integer = LockedForms.Count - 1
                 For current = 0 To LockedForms.Count - 1
-                    If LockedForms(current) IsNot ForThisForm Then
+                    If LockedForms(current).Form IsNot ForThisForm Then
                         Continue For
                     End If
                     Form = LockedForms(current)
