@@ -68,6 +68,8 @@ Partial Public Module _comodMain
                         Dim CombinedSplits As List(Of clSubmitted.clPaidSplit) = Day.GetMergedSplits(_SubmitToPrint.Columns)
                         Roster.rawDays(l).Rows(Roster.rawDays(l).Rows.Count - 1).StaffCode = _SubmitToPrint.Rows(i).StaffCode
 
+                        Dim RunStart As Integer = 0
+
                         For z = 0 To CombinedSplits.Count - 1
                             ' The OrElse order matters: z + 1 is only read once z is known not to
                             ' be the last index. Unless PrintAllShifts is set, only a split that
@@ -75,7 +77,7 @@ Partial Public Module _comodMain
                             If CombinedSplits.Count = 1 OrElse z = CombinedSplits.Count - 1 OrElse Not (CombinedSplits(z).Span.EndTime = CombinedSplits(z + 1).Span.StartTime) OrElse PrintAllShifts = True Then
                                 Dim Split As New clRoster.clSplit
 
-                                Split.Span.StartTime = CombinedSplits(z).Span.StartTime
+                                Split.Span.StartTime = CombinedSplits(RunStart).Span.StartTime
                                 Split.Span.EndTime = CombinedSplits(z).Span.EndTime
                                 ' When the role type is empty, the allowance name is shown
                                 ' instead.
@@ -83,6 +85,7 @@ Partial Public Module _comodMain
                                 Split.Department = CombinedSplits(z).Department
 
                                 Roster.rawDays(l).Rows(Roster.rawDays(l).Rows.Count - 1).Splits.Add(Split)
+                                RunStart = z + 1
                             End If
                         Next z
                     End If
