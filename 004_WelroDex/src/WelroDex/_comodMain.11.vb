@@ -148,22 +148,29 @@ Partial Module _comodMain
     End Function
 
     ''' <summary>
-    ''' Returns every split in its original order, each with a new clPeriod built from its span; no
-    ''' split is dropped here.
+    ''' Returns the splits in their original order, each with a new clPeriod built from its span,
+    ''' leaving out splits whose role is marked NoRosterPrint.
     ''' </summary>
     Public Function PrintedSplits(ByVal RosterSplits As clHoursRoster.clSplits, ByVal payUse As clGroups.clPayGroup, Optional ByVal StaffIndex As Integer = -1, Optional ByVal gStaff As clStaff = Nothing) As clHoursRoster.clSplits
         Dim Result As New clHoursRoster.clSplits
-        If RosterSplits.Count > 0 Then
+        If RosterSplits.Count > 0 AndAlso Not IsNoRosterPrintSplit(RosterSplits(0), payUse, StaffIndex, gStaff) Then
             Dim FirstSplit As clHoursRoster.clSplit = RosterSplits(0)
             Result.Add(FirstSplit.Department, New clPeriod(FirstSplit.Span), FirstSplit.RoleType, FirstSplit.IsLastSplitForDay, FirstSplit.SendOnSMS, FirstSplit.EndShiftType)
             FirstSplit = Nothing
         End If
         For i As Integer = 1 To RosterSplits.Count - 1
+            If IsNoRosterPrintSplit(RosterSplits(i), payUse, StaffIndex, gStaff) Then Continue For
             Dim ThisSplit As clHoursRoster.clSplit = RosterSplits(i)
             Result.Add(ThisSplit.Department, New clPeriod(ThisSplit.Span), ThisSplit.RoleType, ThisSplit.IsLastSplitForDay, ThisSplit.SendOnSMS, ThisSplit.EndShiftType)
             ThisSplit = Nothing
         Next
         Return Result
+    End Function
+
+    Private Function IsNoRosterPrintSplit(ByVal Split As clHoursRoster.clSplit, ByVal payUse As clGroups.clPayGroup, ByVal StaffIndex As Integer, ByVal gStaff As clStaff) As Boolean
+        If Split.RoleType = "" OrElse StaffIndex = -1 Then Return False
+        Dim RoleIndex As Integer = payUse.IndexOfRole(Split.RoleType, gStaff(StaffIndex).PayGroup)
+        Return RoleIndex <> -1 AndAlso payUse.Roles(RoleIndex).NoRosterPrint
     End Function
 
     ''' <summary>
@@ -248,9 +255,9 @@ Partial Module _comodMain
 
             Dim gMember As Integer = gStaff.IndexOf(ThisCoPrintRow.StaffCode, True)
             If gMember <> -1 AndAlso Not RosterRules2.StaffRosterHelpers.CanViewStaffEntry(modSession.Username, gStaff(gMember), False, False) Then
-                ' AndAlso binds tighter than OrElse, so SEE_FINANCIALS alone passes; the
-                ' hidden-from-non-admins check only applies with SEE_ADMIN_FINANCIALS.
-                If Access.Allowed(enumUserPerm.SEE_FINANCIALS) OrElse Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) AndAlso Not RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(gStaff(gMember)) Then
+                ' SEE_ADMIN_FINANCIALS passes for every member; SEE_FINANCIALS alone passes only
+                ' for members not hidden from non-admins.
+                If Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) OrElse (Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso Not RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(gStaff(gMember))) Then
                     ' HaveExtra is shared across members, so once set it stays true for every
                     ' later member in the section.
                     HaveExtra = True
