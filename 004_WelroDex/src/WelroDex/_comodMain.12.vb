@@ -132,7 +132,7 @@ Partial Public Module _comodMain
 
                 ' Minutes are added for every split except roles flagged NoRosterPrint. Roles not
                 ' found in the pay group still count.
-                For SplitIndex As Integer = 0 To .RosterSplits.Count - 1
+                For SplitIndex As Integer = 0 To If(.RosterSplits Is Nothing, -1, .RosterSplits.Count - 1)
                     Dim RoleIndex As Integer = FindPayGroupRoleIndex(PayGroup, .RosterSplits(SplitIndex).RoleType, Staff(RosterDayIndex).PayGroup)
                     If RoleIndex = -1 OrElse Not PayGroup.Roles(RoleIndex).NoRosterPrint Then
                         HoursCount += GetPeriodMinutes(.RosterSplits(SplitIndex).Span)
