@@ -397,7 +397,7 @@ Partial Public Module _comodMain
         Dim cUsername As String = _comodFiles.AppCredentials.Username
         Dim cInstallCode As String = _comodFiles.AppCredentials.InstallCode
 
-        If My.Application.CommandLineArgs.Count Then
+        If My.Application.CommandLineArgs.Count > 4 Then
             Dim ServerName As String = My.Application.CommandLineArgs.Item(0)
             Dim ServerUserName As String = My.Application.CommandLineArgs.Item(3)
             Dim ServerInstallCode As String = My.Application.CommandLineArgs.Item(4)
