@@ -84,11 +84,12 @@ Partial Public Module _comodMain
             Return False
         End If
 
-        ' Every path through this branch returns False. Even after a backup is restored and sites
-        ' come back, sign-in still ends here with a message.
+        ' This branch returns False with a message unless a backup is restored and sites come
+        ' back, in which case sign-in continues with those sites.
         If g.Items.Count = 0 Then
 
             Dim ud As BackupList = Nothing
+            Dim bSitesRestored As Boolean = False
 
             If GetBackupList(Form,
                              Username2,
@@ -126,22 +127,26 @@ Partial Public Module _comodMain
                                                                         MsgBoxStyle.OkOnly,
                                                                         Nothing)
                             Return False
+                        Else
+                            bSitesRestored = True
                         End If
                     End If
                 End If
             End If
 
-            Dim sMessage As String
-            If Email2 = "" Then
-                sMessage = CStr(LookupString(258062))
-            Else
-                sMessage = StringTable.StringTable.GetMessageText(258034) & Email2 & StringTable.StringTable.GetMessageText(32296)
+            If Not bSitesRestored Then
+                Dim sMessage As String
+                If Email2 = "" Then
+                    sMessage = CStr(LookupString(258062))
+                Else
+                    sMessage = StringTable.StringTable.GetMessageText(258034) & Email2 & StringTable.StringTable.GetMessageText(32296)
+                End If
+                MessageDialogs.MessageBoxCompat.ShowMessage(Form,
+                                                            sMessage & StringTable.StringTable.GetMessageText(258096),
+                                                            MsgBoxStyle.OkOnly,
+                                                            Nothing)
+                Return False
             End If
-            MessageDialogs.MessageBoxCompat.ShowMessage(Form,
-                                                        sMessage & StringTable.StringTable.GetMessageText(258096),
-                                                        MsgBoxStyle.OkOnly,
-                                                        Nothing)
-            Return False
         End If
 
         gOrigLoginSettings = g.LoginSettings
