@@ -259,7 +259,7 @@ Partial Public Module _comodMain
         If My.Application.CommandLineArgs.Count = 5 Then
             LocationOptionsFile.Read(Form, gLocationOptions)
 
-            LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(gLocationOptions, gCurrentLoginSettings)
+            LocOpts = LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(gLocationOptions, gCurrentLoginSettings)
         Else
             If ForcePrivateCloudForSingleSites Then
                 If Not LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.GetFirstAvailable(Form, modSession.Username, gOrigLocationOptions, gLocationOptions, False, False) Then
@@ -339,6 +339,9 @@ Partial Public Module _comodMain
         Else
             Size = graphicsObj.MeasureString(text, pFont)         ' Return the size in pixels
         End If
+
+        objLabel.Dispose()
+        graphicsObj.Dispose()
 
         ' The Single height is converted to Integer, so fractions of a pixel are rounded.
         Return Size.Height
