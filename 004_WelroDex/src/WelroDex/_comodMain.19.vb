@@ -268,19 +268,25 @@ Partial Public Module _comodMain
 
         Dim procs As Process() = Process.GetProcesses()
         Dim i, modCtr As Integer
-        For i = procs.Length - 1 To 0 Step -1
-            Try
-                ' Reading Modules can throw for processes this one may not inspect. Such processes
-                ' are skipped by the empty Catch.
-                For modCtr = 0 To procs(i).Modules.Count - 1
-                    If procs(i).Modules(modCtr).FileName.ToUpper() = ProcessName Then
-                        Return True
-                    End If
-                Next
+        Try
+            For i = procs.Length - 1 To 0 Step -1
+                Try
+                    ' Reading Modules can throw for processes this one may not inspect. Such
+                    ' processes are skipped by the empty Catch.
+                    For modCtr = 0 To procs(i).Modules.Count - 1
+                        If procs(i).Modules(modCtr).FileName.ToUpper() = ProcessName Then
+                            Return True
+                        End If
+                    Next
 
-            Catch ex As Exception
-            End Try
-        Next
+                Catch ex As Exception
+                End Try
+            Next
+        Finally
+            For Each p As Process In procs
+                p.Dispose()
+            Next
+        End Try
         Return False
 
     End Function
