@@ -119,9 +119,9 @@ Partial Public Module _comodMain
     ''' <param name="AllowMultipleAddresses">Allows the function to also check multiple email addresses</param>
     ''' <returns>true or false</returns>
     Public Function CheckEmailAddress(ByVal [Address] As String, ByVal AllowMultipleAddresses As Boolean) As Boolean
-        ' The value returned by Replace is not assigned, so Address keeps its original text for
-        ' the checks below.
-        [Address].Replace(StringTable.StringTable.GetMessageText(21468), StringTable.StringTable.GetMessageText(33868))
+        ' The value returned by Replace is assigned back to Address, so the checks below use the
+        ' replaced text.
+        [Address] = [Address].Replace(StringTable.StringTable.GetMessageText(21468), StringTable.StringTable.GetMessageText(33868))
 
         If AllowMultipleAddresses Then
             ' Each piece is checked on its own. An empty piece, such as the one after a trailing
