@@ -138,7 +138,12 @@ Partial Public Module _comodMain
             ms.Position = 0
 
             ReDim decompressed(originalSize - 1)
-            cs.Read(decompressed, 0, originalSize)
+            Dim totalRead As Integer = 0
+            Do While totalRead < originalSize
+                Dim bytesRead As Integer = cs.Read(decompressed, totalRead, originalSize - totalRead)
+                If bytesRead = 0 Then Exit Do
+                totalRead += bytesRead
+            Loop
             cs.Close()
             ms.Close()
         Catch ex As Exception
