@@ -88,6 +88,10 @@ Partial Public Module _comodMain
                 ElseIf dtmPayDate > CheckDate AndAlso Not ForRoster Then
                     strReturn = "Date selected MUST match the commencing date of payroll period enterred from the payroll code screen." & CStr(dtmPayDate) & "."
                 Else
+                    While dtmPayDate > CheckDate
+                        dtmPayDate = dtmPayDate.AddDays(-14)
+                    End While
+
                     ' Steps the anchor forward a fortnight at a time until it reaches or passes
                     ' CheckDate. With anchor 1st, CheckDate 15th lands exactly (first week) and
                     ' CheckDate 8th stops at 15th (second week).
