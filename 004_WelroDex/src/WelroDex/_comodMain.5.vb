@@ -9,7 +9,7 @@ Partial Public Module _comodMain
         Try
             ' A failed copy is ignored so the launch still goes ahead. The final True overwrites
             ' any existing copy.
-            My.Computer.FileSystem.CopyFile(GetGlobalPath(Paths, AppCredentials.Server & "\", AppCredentials.Username) & CStr(LookupString(256028)), Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Bridato Cloud Roster\", True)
+            My.Computer.FileSystem.CopyFile(GetGlobalPath(Paths, AppCredentials.Server & "\", AppCredentials.Username) & CStr(LookupString(256028)), Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Bridato Cloud Roster\" & System.IO.Path.GetFileName(CStr(LookupString(256028))), True)
         Catch
         End Try
 
@@ -40,11 +40,11 @@ Partial Public Module _comodMain
 
             End If
 
-            ' With any arguments present, argument 0 replaces the server and arguments 3 and 4
+            ' With at least five arguments present, argument 0 replaces the server and arguments 3 and 4
             ' replace the username and password, overriding every value set above. Index 4 is
             ' read, so at least five arguments must be present, and this block runs outside the
             ' Try below.
-            If My.Application.CommandLineArgs.Count > 0 Then
+            If My.Application.CommandLineArgs.Count > 4 Then
                 .server = My.Application.CommandLineArgs(0)
                 .username = My.Application.CommandLineArgs(3)
                 .password = My.Application.CommandLineArgs(4)
@@ -74,7 +74,7 @@ Partial Public Module _comodMain
                 awardTesterParams.title & """ """ &
                 awardTesterParams.bridaToUsername & """ """ &
                 awardTesterParams.bridaToPassword & """" &
-                If(awardTesterParams.includeStartDate = True, "--startdate " & Format(awardTesterParams.startDate, "dd-MMM-yyyy") & """", "")
+                If(awardTesterParams.includeStartDate = True, " ""--startdate " & Format(awardTesterParams.startDate, "dd-MMM-yyyy") & """", "")
 
             If OverrideFullPathToAwardTester = "" Then
 
