@@ -8,7 +8,7 @@ Partial Public Module _comodMain
         Dim z As Boolean = False
         For d As Integer = 0 To ClockFileToMerge.Days.Count - 1
             For ee As Integer = 0 To ClockFileToMerge.Days(d).Entries.Count - 1
-                If d > OrigClockFile.Days.Count Then Continue For
+                If d >= OrigClockFile.Days.Count Then Continue For
                 Dim r As Boolean = False
                 ' A copy, so dropping duplicates below leaves the merge file's own list unchanged.
                 Dim NewClocks As List(Of clClockTimes.clClock) = Clone(Of List(Of clClockTimes.clClock))(ClockFileToMerge.Days(d).Entries(ee).ClockTimes)
@@ -36,6 +36,7 @@ Partial Public Module _comodMain
                         ' Two clocks count as the same when their Time values are equal.
                         If OrigClockFile.Days(d).Entries(ix).ClockTimes(tt).Time = c.Time Then
                             NewClocks.RemoveAt(k)
+                            Exit For
                         End If
                     Next
                     k -= 1
@@ -70,7 +71,7 @@ Partial Public Module _comodMain
             ' Days are keyed by date, so the same date is looked up in the original.
             Dim d As Date = ClockFileToMerge.Days.Keys(i)
             For ee As Integer = 0 To ClockFileToMerge.Days(d).Entries.Count - 1
-                If i > OrigClockFile.Days.Count Then Continue For
+                If Not OrigClockFile.Days.Items.ContainsKey(d) Then Continue For
 
                 Dim r As Boolean = False
 
@@ -94,6 +95,7 @@ Partial Public Module _comodMain
                     For tt As Integer = 0 To OrigClockFile.Days(d).Entries(ix).Times.Count - 1
                         If OrigClockFile.Days(d).Entries(ix).Times(tt).Time = c.Time Then
                             NewClocks.RemoveAt(k)
+                            Exit For
                         End If
                     Next
                     k -= 1
@@ -127,8 +129,7 @@ Partial Public Module _comodMain
                 Exit Sub
             ElseIf NewWork.StartTime > Split.StartTime Then
                 If NewWork.EndTime < Split.EndTime Then
-                    NewWork.EndTime = Split.StartTime
-                    NewSplit.Add(NewWork)
+                    Continue For
                 Else
                     ' A segment starting inside Split is moved to start at its end, e.g. 10-14
                     ' against 9-12 becomes 12-14. Zero-length leftovers are dropped.
@@ -144,10 +145,11 @@ Partial Public Module _comodMain
                     TempSplit.EndTime = Split.StartTime
                     NewWork.StartTime = Split.EndTime
                     NewSplit.Add(NewWork)
-                    NewSplit.Add(TempSplit)
+                    If TempSplit.StartTime <> TempSplit.EndTime Then NewSplit.Add(TempSplit)
                 Else
                     ' For example, 8-10 against 9-12 becomes 8-9.
                     NewWork.EndTime = Split.StartTime
+                    If NewWork.StartTime = NewWork.EndTime Then Continue For
                     NewSplit.Add(NewWork)
                 End If
             Else
