@@ -30,7 +30,7 @@ Partial Public Module _comodMain
             ElseIf S.StartTime > Split.StartTime Then
                 ' A segment that starts later and ends at or after the new one is pushed to start
                 ' at the new end. For example, new 09:00-12:00 with existing 10:00-14:00 gives
-                ' 12:00-14:00. A zero-length result is dropped.
+                ' 12:00-14:00. A zero-length result, or a segment inside the new one, is dropped.
                 If S.EndTime >= Split.EndTime Then
                     If S.StartTime < Split.EndTime Then
                         S.StartTime = Split.EndTime
@@ -38,9 +38,6 @@ Partial Public Module _comodMain
                     If S.StartTime <> S.EndTime Then
                         NewSplitList.Add(S)
                     End If
-                Else
-                    S.EndTime = Split.StartTime
-                    NewSplitList.Add(S)
                 End If
             ElseIf S.EndTime > Split.StartTime Then
                 If S.EndTime <= Split.EndTime Then
@@ -103,9 +100,6 @@ Partial Public Module _comodMain
                     If S.StartTime <> S.EndTime Then
                         NewSplitList.Add(S)
                     End If
-                Else
-                    S.EndTime = Split.Span.StartTime.ToDate(OnDate, False)
-                    NewSplitList.Add(S)
                 End If
             ElseIf S.EndTime > Split.Span.StartTime.ToDate(OnDate, False) Then
                 If S.EndTime <= Split.Span.EndTime.ToDate(OnDate, False) Then
@@ -157,9 +151,6 @@ Partial Public Module _comodMain
                     If S.Span.StartTime <> S.Span.EndTime Then
                         AddSplit(NewSplitList, S)
                     End If
-                Else
-                    S.Span.EndTime = Split.Span.StartTime
-                    AddSplit(NewSplitList, S)
                 End If
             ElseIf S.Span.EndTime > Split.Span.StartTime Then
                 If S.Span.EndTime <= Split.Span.EndTime Then
