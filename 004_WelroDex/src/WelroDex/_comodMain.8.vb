@@ -220,10 +220,16 @@ Partial Public Module _comodMain
             Return False
         End If
         Try
-            ' Exceptions here are swallowed, so success depends only on WriteTheXML setting
-            ' outError.
+            ' An exception here is recorded in outError, so success depends on outError being
+            ' empty.
             Cloud.Session.modSession.WriteTheXML(useTrackerKey, Directory, FileName, strOut, NoTimeStamp, SuppressErrors, outError, NoCompression)
         Catch ex As Exception
+            outError = "Error caused writing XML file."
+            Do Until ex Is Nothing
+                outError &= ChrW(&H9999) & ex.Message
+                ex = ex.InnerException
+            Loop
+            If SuppressErrors = False Then MessageBoxCompat.ShowMessage(ParentForm, outError, MsgBoxStyle.OkOnly, Nothing)
         End Try
         Return (outError = "")
     End Function
