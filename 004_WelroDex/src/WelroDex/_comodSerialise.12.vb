@@ -118,6 +118,8 @@ Partial Public Module _comodSerialise
 
         ReadStaffAPI2_0 = StaffUtilsv2_0.modAPIStaffv2_0.Read(Form, MainSiteName, gbUsingSiteLevelDepartments, False, False, outOrigStaff, outStaffToChange, ReEnableControlsOnSuccess, False, False, False)
 
+        If ReadStaffAPI2_0 = False Then Exit Function
+
         ' The staff list is read for the main site, so when a different site is asked for, keep
         ' only staff whose Sites include it. Both lists are filtered the same way so they still
         ' match item for item.
