@@ -247,12 +247,12 @@ Partial Public Module _comodSerialise
                 'Nothing
             Else
                 Dim DifferentLengths As Boolean = False
-                ' Uses clkBefore's day count as the index into clkAfter. If clkAfter has fewer
-                ' days, the out-of-range error lands in the Catch and nothing is sent.
+                ' Uses clkBefore's day count as the index into clkAfter. A day missing from
+                ' clkAfter counts as different.
                 For d = clkBefore.Days.Count - 1 To 0 Step -1
                     ' Only a drop in entry count counts as different. Equal or larger counts on
                     ' every day send nothing.
-                    If clkAfter.Days(d).Entries.Count < clkBefore.Days(d).Entries.Count Then
+                    If d >= clkAfter.Days.Count OrElse clkAfter.Days(d).Entries.Count < clkBefore.Days(d).Entries.Count Then
                         DifferentLengths = True
                         Exit For
                     End If
@@ -262,7 +262,7 @@ Partial Public Module _comodSerialise
                     #Region "BEFORE Version"
                     Dim beforedata As String = ObsaTo.Core.JSONSerialise(clkBefore)
                     Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(beforedata), 0,
-                             0, writable:=False, publiclyVisible:=True)
+                             System.Text.Encoding.ASCII.GetBytes(beforedata).Length, writable:=False, publiclyVisible:=True)
                         EmailMsg.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("BEFORE.ass.txt", ms))
                         ms.Close()
                     End Using
@@ -271,7 +271,7 @@ Partial Public Module _comodSerialise
                     #Region "AFTER Version"
                     Dim afterdata As String = ObsaTo.Core.JSONSerialise(clkAfter)
                     Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(afterdata), 0,
-                            0, writable:=False, publiclyVisible:=True)
+                            System.Text.Encoding.ASCII.GetBytes(afterdata).Length, writable:=False, publiclyVisible:=True)
                         EmailMsg.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("AFTER.ass.txt", ms))
                         ms.Close()
                     End Using
@@ -287,7 +287,7 @@ Partial Public Module _comodSerialise
                         mobiledata &= MobileClockFile(i)
                     Next
                     Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(mobiledata), 0,
-                            0, writable:=False, publiclyVisible:=True)
+                            System.Text.Encoding.ASCII.GetBytes(mobiledata).Length, writable:=False, publiclyVisible:=True)
                         EmailMsg.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("MobileClockFile_FileName.ass.txt", ms))
                         ms.Close()
                     End Using
