@@ -225,6 +225,8 @@ Partial Public Module _comodSerialise
                                                                   StartDate.AddDays(-1), EndDate.AddDays(1), outOrigTimesheetv2_0, outTimesheetToChangev2_0, ReEnableControlsOnSuccess)
         End If
 
+        If Result = False Then Return Result
+
         Dim InvalidRoleCount As Integer = 0
         '*** Copy of the Timesheet before the Roles are validated.
         Dim OriginalTimesheetOrigv2_0 As Timesheet = Nothing
@@ -272,12 +274,12 @@ Partial Public Module _comodSerialise
                         PayGroupJson = ObsaTo.Core.JSONSerialise(PayGroup)
                     End If
 
-                    Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), 0, 0, False, True)
+                    Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), 0, Encoding.ASCII.GetByteCount(StaffJson), False, True)
                         Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("", StaffStream))
                         StaffStream.Close()
                     End Using
 
-                    Using PayGroupStream As New MemoryStream(Encoding.ASCII.GetBytes(PayGroupJson), 0, 0, False, True)
+                    Using PayGroupStream As New MemoryStream(Encoding.ASCII.GetBytes(PayGroupJson), 0, Encoding.ASCII.GetByteCount(PayGroupJson), False, True)
                         Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("", PayGroupStream))
                         PayGroupStream.Close()
                     End Using
