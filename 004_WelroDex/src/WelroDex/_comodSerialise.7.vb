@@ -18,11 +18,11 @@ Partial Public Module _comodSerialise
                 Dim SiteUsername As String = _comodFiles.AppCredentials.Username
                 Dim SiteInstallCode As String = _comodFiles.AppCredentials.InstallCode
 
-                ' When any command-line arguments are given, at least five are required: the
-                ' server comes from index 0, the username from index 3 and the install code from
-                ' index 4. Indices 1 and 2 are not read here. Fewer than five arguments throws an
-                ' index-out-of-range error.
-                If My.Application.CommandLineArgs.Count <> 0 Then
+                ' When at least five command-line arguments are given, the server comes from
+                ' index 0, the username from index 3 and the install code from index 4. Indices 1
+                ' and 2 are not read here. With fewer than five arguments the stored credentials
+                ' are used.
+                If My.Application.CommandLineArgs.Count >= 5 Then
                     ServerName = My.Application.CommandLineArgs(0)
                     SiteUsername = My.Application.CommandLineArgs(3)
                     SiteInstallCode = My.Application.CommandLineArgs(4)
