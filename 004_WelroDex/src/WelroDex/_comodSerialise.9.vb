@@ -132,6 +132,7 @@ Partial Public Module _comodSerialise
 
         SiteSettings = UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertToclSiteSettingsForPrinting(ChangedUserSettings)
         Colours = CType(ConvertColoursForPrinting(ChangedUserSettings), clColours)
+        Call ApplyPastelColours()
         Depts = UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertToclDepartmentsForPrinting(ChangedUserSettings)
 
     End Sub
@@ -158,7 +159,9 @@ Partial Public Module _comodSerialise
             Dim outOrigUserSettings As UserSettings = Nothing
             Dim outUserSettingsToChange As UserSettings = Nothing
             ReadSiteSettings = UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Read(Form, modSession.Username, outOrigUserSettings, outUserSettingsToChange, ReEnableControlsOnSuccess, False)
-            SiteSettings = UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertToclSiteSettingsForPrinting(outUserSettingsToChange)
+            If ReadSiteSettings Then
+                SiteSettings = UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.ConvertToclSiteSettingsForPrinting(outUserSettingsToChange)
+            End If
             Exit Function
         End If
 
