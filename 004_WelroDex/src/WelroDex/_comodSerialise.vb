@@ -170,8 +170,8 @@ Partial Public Module _comodSerialise
             Colours = ConvertColoursForPrinting(changedMappings)
             Return False
         End If
-        ' Reaching this line needs GarviDex set, since it is dereferenced without a check.
-        If GarviDex.RunningParallelPayrolls Then
+        ' Parallel data is read only when GarviDex is set.
+        If GarviDex IsNot Nothing AndAlso GarviDex.RunningParallelPayrolls Then
             ' Parallel data is applied over the mapping result. A failed parallel read leaves
             ' GlobalSettings as mapped and does not change the return value.
             If WelroDex.ParallelUtilsv2_0.modAPIParallelsv2_0.Read(Form, WelroDex.Cloud.Session.modSession.Username, New ObsaTo.Core.Parallel, changedParallels, ReEnableControlsOnSuccess, SuppressAllErrorMessages) Then
