@@ -122,7 +122,7 @@ Public Module _comodUpgrade
 
         DispMessage = "--------------------"
         Data = ""
-        Data = Data & Format(Now, "MMM d, yyyy h:mmam/pm")
+        Data = Data & Format(Now, "MMM d, yyyy h:mmtt")
 
         If e Is Nothing = False Then
             Data = Data & e.ToString
@@ -142,7 +142,7 @@ Public Module _comodUpgrade
         FileN = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\" & My.Application.Info.AssemblyName & "_errorlog.txt"
         DispMessage = "--------------------"
         Data = ""
-        Data = Data & Format(Now, "MMM d, yyyy h:mmam/pm") & Message
+        Data = Data & Format(Now, "MMM d, yyyy h:mmtt") & Message
 
         Data = Data & vbCrLf & DispMessage & vbCrLf
         My.Computer.FileSystem.WriteAllText(FileN, Data, True)
