@@ -113,21 +113,21 @@ Public Class clAccess
             mAPIPermissions.Add(NewPermission)
         End Sub
         Private Sub SetAPIDesktopPermissions(ByVal SiteName As String, _
-                                             ByVal Desktop As enumUserPerm)
+                                             ByVal Desktop As enumUserPerm, ByVal value As Boolean)
             If SiteName = _comodFiles.AppCredentials.Username Then
-                mMainSiteAPIPermissions.Desktop = Desktop
+                mMainSiteAPIPermissions.Desktop = If(value, mMainSiteAPIPermissions.Desktop Or Desktop, mMainSiteAPIPermissions.Desktop And Not Desktop)
                 Exit Sub
             End If
             For k As Integer = 0 To mAPIPermissions.Count - 1
                 If mAPIPermissions(k).SiteName = SiteName Then
-                    mAPIPermissions(k).Desktop = Desktop
+                    mAPIPermissions(k).Desktop = If(value, mAPIPermissions(k).Desktop Or Desktop, mAPIPermissions(k).Desktop And Not Desktop)
                     Exit Sub
                 End If
             Next
 
             Dim NewPermission As New APIPermission
             NewPermission.SiteName = SiteName
-            NewPermission.Desktop = Desktop
+            If value Then NewPermission.Desktop = Desktop
             mAPIPermissions.Add(NewPermission)
         End Sub
         Default Public Property Allowed(ByVal Action As enumUserPerm) As Boolean
@@ -148,7 +148,7 @@ Public Class clAccess
                 Return False
             End Get
             Set(value As Boolean)
-                SetAPIDesktopPermissions(Session.Username, Action)
+                SetAPIDesktopPermissions(Session.Username, Action, value)
             End Set
         End Property
         Public Property SiteIsAvailable(ByVal SiteName As String) As Boolean
@@ -293,7 +293,7 @@ Public Class clAccess
 
     Public Function Allowed(ByVal Action As enumUserPerm) As Boolean
         If mbIsSystemEngineer Then Return True
-        If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex <= Users.Count Then
+        If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex < Users.Count Then
             Return Users(LoggedInUserIndex).Allowed(Action)
         End If
         Return False
@@ -321,14 +321,14 @@ Public Class clAccess
 
             If LoggedInUserIndex = -1 Then Return False
 
-            If LoggedInUserIndex <= Users.Count Then
+            If LoggedInUserIndex < Users.Count Then
 
                 If _comodFiles.GarviDex.EnablePayroll Then
                     If Users(LoggedInUserIndex)(enumUserPerm.PAYROLL_MODULE) Then Return True
                 End If
 
                 If _comodFiles.GarviDex.EnableHR Then
-                    Return Users(LoggedInUserIndex)(enumUserPerm.DENY_HR_MODULE)
+                    Return Users(LoggedInUserIndex).IsAdmin OrElse Not Users(LoggedInUserIndex)(enumUserPerm.DENY_HR_MODULE)
                 End If
 
                 Return False
@@ -347,7 +347,7 @@ Public Class clAccess
     Public Function SiteIsAvailable(ByVal SiteName As String) As Boolean
         If mbIsSystemEngineer Then Return True
         If LoggedInUserIndex = -1 Then Return False
-        If LoggedInUserIndex <= Users.Count Then
+        If LoggedInUserIndex < Users.Count Then
             Return Users(LoggedInUserIndex).SiteIsAvailable(SiteName)
         End If
         Return False
@@ -401,7 +401,7 @@ Public Class clAccess
         If LoggedInUserIndex = -1 Then
             Return False
         End If
-        If LoggedInUserIndex > Users.Count Then
+        If LoggedInUserIndex >= Users.Count Then
             Return False
         End If
         Return Users(LoggedInUserIndex).IsAdmin
