@@ -325,24 +325,24 @@ Partial Public Class clAddClockTimes
 
 	''' <summary>
 	''' Returns Nothing for every day but the first of a week. For the first day it returns the
-	''' index before the first week starting on or before the date, or 0.
+	''' index before the last week starting on or before the date, or Nothing when there is none.
 	''' </summary>
 	Private Function PayWeekJumps_AndOut_NextClkDetail(ByVal clockDetails As List(Of ClockDetails), startOfWeek As DateTime, ByVal offset_num As Integer) As Integer?
 		If offset_num = 0 AndAlso clockDetails.Any() Then
-			Dim idx = clockDetails.FindIndex(Function(item) item.API_ClockTimesToChange.StartDate <= startOfWeek)
-			Return If(idx > 0, idx - 1, 0)
+			Dim idx = clockDetails.FindLastIndex(Function(item) item.API_ClockTimesToChange.StartDate <= startOfWeek)
+			Return If(idx > 0, idx - 1, CType(Nothing, Integer?))
 		End If
 		Return Nothing
 	End Function
 
 	''' <summary>
-	''' Returns the index after the first week ending on or after the date, or 0 when that week is
-	''' the last.
+	''' Returns the index of the first week ending on or after the next day, or Nothing when no
+	''' loaded week holds it.
 	''' </summary>
 	Private Function PayWeekJumps_InsOuts_NextClkDetail(ByVal clockDetails As List(Of ClockDetails), startOfWeek As DateTime) As Integer?
 		If clockDetails.Any() Then
-			Dim idx% = clockDetails.FindIndex(Function(item) item.API_ClockTimesToChange.EndDate >= startOfWeek)
-			Return If(idx < clockDetails.Count - 1, idx + 1, 0)
+			Dim idx% = clockDetails.FindIndex(Function(item) item.API_ClockTimesToChange.EndDate >= startOfWeek.AddDays(1))
+			Return If(idx <> -1, idx, CType(Nothing, Integer?))
 		End If
 		Return Nothing
 	End Function
@@ -397,6 +397,7 @@ Partial Public Class clAddClockTimes
 		If DefaultDayWindowsOverlap(ClockInDefaultStartTime, ClockOutDefaultEndTime) Then
 			stillClockedIn = CheckShiftStillOpen(stillClockedIn, firstDay, secondDay, firstIdx, secondIdx)
 			stillClockedIn = MoveEarlyTimeToPreviousDay(stillClockedIn, dayDate, firstDay, secondDay, firstIdx, secondIdx, CLng(staffCode), firstDayChanged, secondDayChanged)
+			If firstIdx = -1 Then firstIdx = EntryLookupModule.FindEntryIndex(firstDay, CLng(staffCode))
 			stillClockedIn = MoveClockOutToPreviousDay(stillClockedIn, firstDay, secondDay, firstIdx, secondIdx, firstDayChanged, secondDayChanged)
 		End If
 
@@ -411,7 +412,7 @@ Partial Public Class clAddClockTimes
 
 	''' <summary>
 	''' Treats the shift as closed when the next day's first time is more than MaxShiftHours after
-	''' the first day's last time. MaxShiftHours is used as set here, without the 14-hour default.
+	''' the first day's last time. A MaxShiftHours of 0 means 14 hours.
 	''' </summary>
 	Private Function CheckShiftStillOpen(ByVal stillClockedIn As Boolean, ByVal firstDay As Core.ClockTimes.Day, ByVal secondDay As Core.ClockTimes.Day, ByVal firstIdx%, ByVal secondIdx%) As Boolean
 		If stillClockedIn AndAlso firstIdx <> -1 AndAlso secondIdx <> -1 AndAlso
@@ -420,7 +421,7 @@ Partial Public Class clAddClockTimes
 			Dim nextTime As Date = secondDay.Entries(secondIdx).Times(0).Time
 			If nextTime > lastTime Then
 				Dim gap As TimeSpan = nextTime - lastTime
-				If CInt(gap.TotalHours) > MaxShiftHours Then Return False
+				If CInt(gap.TotalHours) > If(MaxShiftHours = 0, 14, MaxShiftHours) Then Return False
 			End If
 		End If
 		Return stillClockedIn
@@ -645,7 +646,7 @@ Partial Public Class clAddClockTimes
 				End If
 
 				Dim lastYesterday As Core.ClockTimes.ClockTime = yesterdaysTimes(yesterdaysTimes.Count - 1)
-				lastClockTime = New DateTime(clockTime.AddDays(-1).Year, clockTime.AddDays(-1).Month, clockTime.AddDays(-1).Day, lastYesterday.Time.Hour, lastYesterday.Time.Minute, lastYesterday.Time.Second)
+				lastClockTime = lastYesterday.Time
 				lastIsClockIn = lastYesterday.IsClockIn
 				If lastIsClockIn AndAlso lastClockTime < clockTime Then
 					If (clockTime - lastClockTime).TotalHours > maxHours Then
