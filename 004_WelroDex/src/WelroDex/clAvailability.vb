@@ -142,7 +142,7 @@ Public Class clAvailability
     End Sub
     Private Sub RemoveFromCurrentList(ByVal ThisItem As Entry)
         If _CurrentAvailabilityByStaff Is Nothing Then _CurrentAvailabilityByStaff = New SortedList(Of String, List(Of Entry))
-        ' Matches on staff code, dates and cycle rather than reference. Only the first match is
+        ' Matches the same entry by reference, as the list removal does. Only the first match is
         ' removed.
         If _CurrentAvailabilityByStaff.ContainsKey(ThisItem.StaffCode) Then
             For Pos As Integer = 0 To _CurrentAvailabilityByStaff(ThisItem.StaffCode).Count - 1
@@ -150,7 +150,7 @@ Public Class clAvailability
                 Dim CheckSameStart As Boolean = (_CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos).StartDate = ThisItem.StartDate)
                 Dim CheckSameEnd As Boolean = (_CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos).EndDate = ThisItem.EndDate)
                 Dim CheckSameCycle As Boolean = (_CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos).FortnightlyCycle = ThisItem.FortnightlyCycle)
-                Dim CheckGone As Boolean = (CheckSameStart And CheckSameEnd And CheckSameCycle)
+                Dim CheckGone As Boolean = (CheckSameStart And CheckSameEnd And CheckSameCycle) AndAlso _CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos) Is ThisItem
                 If CheckGone Then
                     _CurrentAvailabilityByStaff(ThisItem.StaffCode).RemoveAt(Pos)
                     Exit For
@@ -258,8 +258,13 @@ Public Class clAvailability
                         ' Compares a Date with the formatted string, which relies on implicit
                         ' conversion back to Date.
                         If (thisDate >= Format(.StartDate, "yyyy/MM/dd")) And (thisDate <= Format(.EndDate, "yyyy/MM/dd")) Then
-                            ' This path applies no fortnight week parity.
+                            ' A weekly roster with a fortnightly entry uses odd weeks from
+                            ' StartDate for days 7 to 13, as in the path above.
                             Dim DayIndexRotation As Integer = CheckDayIndex Mod (If(.FortnightlyCycle, 14, 7))
+                            If Not GarviDex.FortnightlyRoster AndAlso .FortnightlyCycle Then
+                                Dim dtDayA As Date = .StartDate
+                                If (CInt(DateDiff(DateInterval.Day, dtDayA, thisDate)) \ 7) Mod 2 + 1 = 2 Then DayIndexRotation += 7
+                            End If
                             With .Days(DayIndexRotation)
                                 Select Case .AvailabilityType
                                     Case enmAvailTypes.NOT_AT_ALL
