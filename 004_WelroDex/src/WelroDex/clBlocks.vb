@@ -155,10 +155,10 @@ Public Class clBlocks
                 ' position left of its Left.
                 MinutesAfterTime = _Blocks(0).Span.EndTime - EndTime
                 Return _Blocks(0).Right - Math.Truncate(MinutesAfterTime * BlockWidthInMinutes)
-            ElseIf EndTime > _Blocks(Count - 1).Span.StartTime Then
+            ElseIf EndTime >= _Blocks(Count - 1).Span.EndTime Then
                 Return _Blocks(Count - 1).Right
             Else
-                For BlockNo = 1 To Count - 2
+                For BlockNo = 1 To Count - 1
                     EndBlock = _Blocks(BlockNo)
                     If EndTime > EndBlock.Span.StartTime AndAlso EndTime <= EndBlock.Span.EndTime Then
                         MinutesAfterTime = EndBlock.Span.EndTime - EndTime
