@@ -212,7 +212,7 @@ Namespace WelroDex
                             NewColours.Qual(QualColour.Trim) = UserSettings.Colours.Qual(QualColour)
                         Next
                         DefaultUserSettings.Colours = NewColours
-                        UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Write(mBridaToAPI, SiteCode, UserSettings, DefaultUserSettings, UserError)
+                        If Not CheckOnly Then UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Write(mBridaToAPI, SiteCode, UserSettings, DefaultUserSettings, UserError)
                     End If
                 End If
 
@@ -237,7 +237,7 @@ Namespace WelroDex
                         ' Pay details are saved only when at least one qualification key had
                         ' surrounding spaces.
                         If Changed > 0 Then
-                            PayDetailsUtilsv2_0.modAPIPayDetailsv2_0.Write(mBridaToAPI, SiteCode, PayDetails, DefaultPayDetails, UserError)
+                            If Not CheckOnly Then PayDetailsUtilsv2_0.modAPIPayDetailsv2_0.Write(mBridaToAPI, SiteCode, PayDetails, DefaultPayDetails, UserError)
                         End If
                     End If
                 End If
@@ -358,13 +358,6 @@ Namespace WelroDex
                                     MissingDepts.Add(Staff.Items(pCtr).Code, SiteSettings.Departments(jCtr).Trim)
                                 End If
                             End If
-                            If Not StaffList.Contains(SiteSettings.Departments(jCtr)) Then
-                                If MissingDepts.ContainsKey(Staff.Items(pCtr).Code) Then
-                                    MissingDepts(Staff.Items(pCtr).Code) &= "," & SiteSettings.Departments(jCtr)
-                                Else
-                                    MissingDepts.Add(Staff.Items(pCtr).Code, SiteSettings.Departments(jCtr))
-                                End If
-                            End If
                         Next
                         Listing.Items(pCtr).SiteInfo(SiteCode).Departments = DeptsByName
                         If Actions.Contains(eFixThese.TrimQualifications) Then
@@ -385,7 +378,7 @@ Namespace WelroDex
                     ' Staff are written back only when a department or qualification name was
                     ' trimmed.
                     If ChangedCount > 0 Or QualChangedCount > 0 Then
-                        StaffUtilsv2_0.modAPIStaffv2_0.Write(mBridaToAPI, SiteCode, Staff, Listing, Error1)
+                        If Not CheckOnly Then StaffUtilsv2_0.modAPIStaffv2_0.Write(mBridaToAPI, SiteCode, Staff, Listing, Error1)
                     End If
                     ' DeptCheck is raised even when nothing changed, so the form can show missing
                     ' departments from a check run.
@@ -395,8 +388,9 @@ Namespace WelroDex
 
             ''' <summary>
             ''' Only one object is handled per call, and a roster takes precedence over a timesheet.
-            ''' Splits are trimmed in place on the passed object. The result is True when any split
-            ''' Department or Role changed, and callers write the object back only in that case.
+            ''' Splits are trimmed in place on the passed object. The result is True when any
+            ''' published department or split Department or Role changed, and callers write the
+            ''' object back only in that case.
             ''' </summary>
             Public Function FixRosterObject(ByRef ChangeRoster As Core.Roster, ByRef ChangeTimeSheet As Core.Timesheet, ByRef ChangeCount As Integer) As Boolean
                 Dim DeptID As Integer
@@ -416,6 +410,7 @@ Namespace WelroDex
                         For DeptID = 0 To .PublishedDepts.Count - 1
                             If .PublishedDepts(DeptID) <> .PublishedDepts(DeptID).Trim Then
                                 .PublishedDepts(DeptID) = .PublishedDepts(DeptID).Trim
+                                FixRosterObject = True
                             End If
                         Next
                         For RosterDayIndex = 0 To .Days.Count - 1
@@ -508,7 +503,7 @@ Namespace WelroDex
                     pThis = pNow.Date
                     ' The template window spans 7 days, or 14 for fortnightly rosters, counted
                     ' from today. Today plus 6 gives days 0 to 6 inclusive.
-                    pThat = pThis.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
+                    pThat = pThis.AddDays(If(GarviDex.FortnightlyRoster, 13, 6))
 
                     If Actions.Contains(eFixThese.TrimRosters) Then
                         Templates = ListData.Templates
@@ -519,7 +514,7 @@ Namespace WelroDex
                             If RosterUtilsv2_0._Template.modAPITemplate.Read(mBridaToAPI, SiteCode, pThis, pThat, Template, GarviDex, DefaultUserSettings, Listing, PayGroup, PubHols, LocHols, OrigRoster, EditRoster, ErrorStr, True) Then
                                 If FixRosterObject(EditRoster, Nothing, 0) Then
                                     TemplateCount += 1
-                                    RosterUtilsv2_0._Template.modAPITemplate.Write(mBridaToAPI, GarviDex, DefaultUserSettings, Listing, PayGroup, "Cleanup", SiteCode, Template, OrigRoster, EditRoster, ErrorStr)
+                                    If Not CheckOnly Then RosterUtilsv2_0._Template.modAPITemplate.Write(mBridaToAPI, GarviDex, DefaultUserSettings, Listing, PayGroup, "Cleanup", SiteCode, Template, OrigRoster, EditRoster, ErrorStr)
                                 End If
                                 ' Progress here is zero-based. For 5 templates, the first reports
                                 ' 0 of 4 and the last reports 4 of 4.
@@ -536,7 +531,7 @@ Namespace WelroDex
                             If RosterUtilsv2_0.modAPIRosterv2_0.Read(mBridaToAPI, SiteCode, pThis, pThat, GarviDex, DefaultUserSettings, Listing, PayGroup, PubHols, LocHols, OrigRoster, EditRoster, ErrorStr, False) Then
                                 If FixRosterObject(EditRoster, Nothing, 0) Then
                                     RosterCount += 1
-                                    RosterUtilsv2_0.modAPIRosterv2_0.Write(mBridaToAPI, GarviDex, DefaultUserSettings, Listing, PayGroup, "Cleanup", SiteCode, pThis, OrigRoster, EditRoster, ErrorStr)
+                                    If Not CheckOnly Then RosterUtilsv2_0.modAPIRosterv2_0.Write(mBridaToAPI, GarviDex, DefaultUserSettings, Listing, PayGroup, "Cleanup", SiteCode, pThis, OrigRoster, EditRoster, ErrorStr)
                                 End If
                                 RaiseEvent UpdateInfo(SiteCode, cConst.enFiles.Rosters, cConst.enFiles.Rosters, Now, Now, RosCtr, Rosters.Count - 1, RosterCount)
                             End If
@@ -552,7 +547,7 @@ Namespace WelroDex
                             If TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(mBridaToAPI, SiteCode, Core.TimesheetType.ORIGINAL, pThis, pThat, OrigTimesheet, EditTimesheet, ErrorStr) Then
                                 If FixRosterObject(Nothing, EditTimesheet, 0) Then
                                     TSCount += 1
-                                    TimesheetUtilsv2_0.modAPITimesheetv2_0.Write(mBridaToAPI, GarviDex, SiteCode, Core.TimesheetType.ORIGINAL, pThis, OrigTimesheet, EditTimesheet, ErrorStr)
+                                    If Not CheckOnly Then TimesheetUtilsv2_0.modAPITimesheetv2_0.Write(mBridaToAPI, GarviDex, SiteCode, Core.TimesheetType.ORIGINAL, pThis, OrigTimesheet, EditTimesheet, ErrorStr)
                                 End If
                                 RaiseEvent UpdateInfo(SiteCode, cConst.enFiles.Timesheets, cConst.enFiles.Timesheets, Now, Now, TSCtr, Timesheets.Count - 1, TSCount)
                             End If
@@ -571,18 +566,21 @@ Namespace WelroDex
                         ' The shared session slot points at the paysheet session during this loop
                         ' and is put back afterwards.
                         _comodMain.BridaToAPIv2_0 = CopyCore
-                        For PayCtr = 0 To Timesheets.Count - 1
-                            pThis = Timesheets(PayCtr).StartDate
-                            pThat = Timesheets(PayCtr).EndDate
-                            If TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(CopyCore, SiteCode, Core.TimesheetType.PAYROLL, pThis, pThat, OrigTimesheet, EditTimesheet, ErrorStr) Then
-                                If FixRosterObject(Nothing, EditTimesheet, 0) Then
-                                    PayChangeCount += 1
-                                    TimesheetUtilsv2_0.modAPITimesheetv2_0.Write(CopyCore, GarviDex, SiteCode, Core.TimesheetType.PAYROLL, pThis, OrigTimesheet, EditTimesheet, ErrorStr)
+                        Try
+                            For PayCtr = 0 To Timesheets.Count - 1
+                                pThis = Timesheets(PayCtr).StartDate
+                                pThat = Timesheets(PayCtr).EndDate
+                                If TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(CopyCore, SiteCode, Core.TimesheetType.PAYROLL, pThis, pThat, OrigTimesheet, EditTimesheet, ErrorStr) Then
+                                    If FixRosterObject(Nothing, EditTimesheet, 0) Then
+                                        PayChangeCount += 1
+                                        If Not CheckOnly Then TimesheetUtilsv2_0.modAPITimesheetv2_0.Write(CopyCore, GarviDex, SiteCode, Core.TimesheetType.PAYROLL, pThis, OrigTimesheet, EditTimesheet, ErrorStr)
+                                    End If
+                                    RaiseEvent UpdateInfo(SiteCode, cConst.enFiles.Timesheets, cConst.enFiles.Paysheets, Now, Now, PayCtr, Timesheets.Count - 1, PayChangeCount)
                                 End If
-                                RaiseEvent UpdateInfo(SiteCode, cConst.enFiles.Timesheets, cConst.enFiles.Paysheets, Now, Now, PayCtr, Timesheets.Count - 1, PayChangeCount)
-                            End If
-                        Next
-                        _comodMain.BridaToAPIv2_0 = SaveCore
+                            Next
+                        Finally
+                            _comodMain.BridaToAPIv2_0 = SaveCore
+                        End Try
                     End If
                 End If
             End Sub
@@ -642,10 +640,10 @@ Namespace WelroDex
                                     Next
                                 Next
                                 ' Each week is written at most once, however many entries changed.
-                                ' Progress is raised only for weeks that were written.
+                                ' Progress is raised only for weeks that changed.
                                 If Fixed Then
                                     ChangeCount += 1
-                                    ClockTimeUtilsv2_0.modAPIClockTimev2_0.Write(mBridaToAPI, SiteCode, StartDate, False, OrigClockTimes, EditClockTimes, ErrorStr)
+                                    If Not CheckOnly Then ClockTimeUtilsv2_0.modAPIClockTimev2_0.Write(mBridaToAPI, SiteCode, StartDate, False, OrigClockTimes, EditClockTimes, ErrorStr)
                                     RaiseEvent UpdateInfo(SiteCode, cConst.enFiles.Clocktimes, cConst.enFiles.Clocktimes, Now, Now, Done, WeekCount, ChangeCount)
                                 End If
                             End If
