@@ -415,9 +415,10 @@ Namespace WelroDex
     End Sub
 
     ''' <summary>
-    ''' Scans days FromiDay to 6 for ForStaffCode, starting at index FromItime on each day. Returns
-    ''' the first clock-out whose minutes since midnight are not earlier than the clock-in's, or
-    ''' Nothing when none matches.
+    ''' Scans days FromiDay to 6 for ForStaffCode, starting at index FromItime on the first day and
+    ''' at index 0 on later days. On the first day it returns the first clock-out whose minutes
+    ''' since midnight are not earlier than the clock-in's. On a later day the first time found
+    ''' decides: a clock-out is returned, a clock-in gives Nothing. Nothing when none matches.
     ''' </summary>
     Public Function NextClockOutTime(ByVal ForStaffCode As String, ByVal FromiDay As Integer, ByVal FromItime As Integer, ByVal ClockInItem As clClock) As clClock
         Dim iDay As Integer
@@ -435,15 +436,16 @@ Namespace WelroDex
                     If theEntry.StaffCode = ForStaffCode Then
 
                         iCount = theEntry.ClockTimes.Count - 1
-                        For iTime = FromItime To iCount
+                        For iTime = If(iDay = FromiDay, FromItime, 0) To iCount
 
                             theTime = theEntry.ClockTimes.Item(iTime)
 
                             If theTime.IsClockIn Then
+                                If iDay > FromiDay Then Return Nothing
                                 Continue For
                             End If
 
-                            If iDay >= FromiDay AndAlso theTime.Time.MinutesSinceMidnight >= ClockInItem.Time.MinutesSinceMidnight Then
+                            If iDay > FromiDay OrElse theTime.Time.MinutesSinceMidnight >= ClockInItem.Time.MinutesSinceMidnight Then
                                 Return theTime
                             Else
                                 Continue For
