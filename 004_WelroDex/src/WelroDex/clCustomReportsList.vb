@@ -30,7 +30,7 @@ Namespace WelroDex
 	Public Function indexofCustomId(ByVal CustomId As String) As Integer
 
 		For i = 0 To Me.Count - 1
-			If Item(i).CustomReportId.ToUpper = CustomId.ToUpper Then Return i
+			If Item(i).CustomReportId IsNot Nothing AndAlso Item(i).CustomReportId.ToUpper = CustomId.ToUpper Then Return i
 		Next
 		Return -1
 
@@ -73,7 +73,7 @@ Namespace WelroDex
 
         Return L
 	End Function
-	Public Function ReadCustomReportsForUser(ByVal Username As String) As Boolean
+	Public Function ReadCustomReportsForUser(ByVal Username As String, Optional ByVal Sites As List(Of String) = Nothing) As Boolean
 
 		Dim U As Utils
 		Dim dt As DataTable
@@ -83,7 +83,7 @@ Namespace WelroDex
 		' True.
 		If Username = "" Then GoTo gohome
 
-		Dim L As List(Of String) = GetSitesForUser()
+		Dim L As List(Of String) = If(Sites, GetSitesForUser())
 		U = New Utils
 
 		LastNewId = ""
@@ -117,8 +117,7 @@ gohome:
 
         Dim L As New List(Of String)
         L.Add(SiteCode)
-        ReadCustomReportsForUser(Username)
-        Return True
+        Return ReadCustomReportsForUser(Username, L)
 
     End Function
     Public Function SaveCustomReports(ByVal SiteCode As String, ByVal Username As String, ByVal ThisReport As clCustomReportsList.clCustomReport, Optional ByVal Action As String = "U") As Boolean
