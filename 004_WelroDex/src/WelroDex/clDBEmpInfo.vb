@@ -627,7 +627,7 @@ Public Class clDBEmpInfo
             ' are on, the pay batch is the key. If neither the site nor the batch setting applies,
             ' the key stays "".
             If SiteGarviDex.MYOBBySite = True Then
-                If SepPayrollForMainSite = "" Then
+                If SepPayrollForMainSite <> "" Then
                     useBatch = SepPayrollForMainSite
                 Else
                     useBatch = SiteName
@@ -682,7 +682,7 @@ Public Class clDBEmpInfo
             ' Batch key selection matches GetMappedColumn, so both mapping sources are keyed the
             ' same way.
             If SiteGarviDex.MYOBBySite = True Then
-                If SepPayrollForMainSite = "" Then
+                If SepPayrollForMainSite <> "" Then
                     useBatch = SepPayrollForMainSite
                 Else
                     useBatch = SiteName
