@@ -97,10 +97,12 @@ Partial Public Class clDB_ADP_PAYFORCE
         If intCompanyFile = -1 Then
             'prob not ever going to happen.
             outError = "No company file nominated for store: " & FullSiteName & "."
+            csv = New PayrollBatch
             Return False
         Else
             If Mappings.CompanyFiles(intCompanyFile).CompanyFile.Trim = "" Then
                 outError = "No company file nominated for store: " & FullSiteName & "."
+                csv = New PayrollBatch
                 Return False
             End If
             strCompanyFile = Mappings.CompanyFiles(intCompanyFile).CompanyFile.Trim
