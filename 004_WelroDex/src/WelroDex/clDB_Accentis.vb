@@ -15,8 +15,8 @@ Public Class clDB_Accentis
     Private p_Batch As New PayrollBatch
 
     ''' <summary>
-    ''' Lines collected in memory for the run, one StaffRecord2 per employee, built up by
-    ''' Write_Timesheet.
+    ''' Lines collected in memory for the current store, one StaffRecord2 per employee, built up
+    ''' by Write_Timesheet.
     ''' </summary>
     Private Class PayrollBatch
         Public Employees As New List(Of StaffRecord2)
@@ -95,9 +95,9 @@ Public Class clDB_Accentis
                     If sLine <> "" Then sLine &= vbCrLf
                     sLine = sLine & Employees(i).ExternalCode & "," & "," &
                                 Employees(i).Lines(n).Date.ToString("ddMMyyyy") & "," & "," & "," & "," & "," &
-                                CStr(Employees(i).Lines(n).Hours) & "," & "," &
+                                Employees(i).Lines(n).Hours.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & "," &
                                 Employees(i).Lines(n).Category & "," & "," &
-                                If(Mappings.DoNotUpdateHourlyRates, "", CStr(Employees(i).Lines(n).Rate))
+                                If(Mappings.DoNotUpdateHourlyRates, "", Employees(i).Lines(n).Rate.ToString(System.Globalization.CultureInfo.InvariantCulture))
                 Next
                 sFile &= sLine & vbCrLf
             Next
@@ -219,6 +219,8 @@ Public Class clDB_Accentis
         ' MonthlyRun is taken from IsWeekly, and it picks the 6-day or 13-day offset used in the
         ' file name.
         MonthlyRun = IsWeekly
+        ' Each store starts with an empty batch, so its file holds only its own lines.
+        p_Batch = New PayrollBatch
         Return True
     End Function
 
