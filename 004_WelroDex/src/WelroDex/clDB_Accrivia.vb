@@ -75,8 +75,8 @@ Public Class clDB_Accrivia
 
         ' The period end is the start plus 6 days when weekly, otherwise plus 13. For example, a
         ' Monday start gives a Sunday end one or two weeks later.
-        Dim fileTXT As String = "Company Name" & vbTab & SiteName & vbTab & "Period End Date" & vbTab & PeriodStart.AddDays(If(IsWeekly, 6, 13)).ToString("dd/MM/yyyy") & vbTab
-        fileTXT &= "Staff No." & vbTab & "Employee Name" & vbTab & "Date" & vbTab & "Day" & vbTab & "Start" & vbTab & "Finish" & vbTab & "Hours Worked" & vbTab & "Department" & vbTab & "Sick Leave" & vbTab & "Allowance" & vbTab & "Overtime" & vbTab
+        Dim fileTXT As String = "Company Name" & vbTab & SiteName & vbCr & vbCr & "Period End Date" & vbTab & PeriodStart.AddDays(If(IsWeekly, 6, 13)).ToString("dd/MM/yyyy") & vbTab & vbCr
+        fileTXT &= "Staff No." & vbTab & "Employee Name" & vbTab & "Date" & vbTab & "Day" & vbTab & "Start" & vbTab & "Finish" & vbTab & "Hours Worked" & vbTab & "Department" & vbTab & "Sick Leave" & vbTab & "Allowance" & vbTab & "Overtime" & vbTab & vbCr
         Dim rows As String = ""
         For s As Integer = 0 To useSubmit.Rows.Count - 1
             Dim EmpIndex As Integer = useSubmit.Staff.IndexOf(useSubmit.Rows(s).StaffCode, True)
@@ -116,8 +116,9 @@ Public Class clDB_Accrivia
                         ' counts. For example, 09:00 to 17:30 is 510 minutes, written as 8.50
                         ' hours.
                         Dim spanTime As TimeSpan = sp.Span.EndTime.ToDate(Now, False) - sp.Span.StartTime.ToDate(Now, False)
+                        If spanTime.Ticks < 0 Then spanTime = spanTime.Add(TimeSpan.FromDays(1))
 
-                        If rows <> "" Then rows &= vbTab
+                        If rows <> "" Then rows &= vbCr
 
                         Dim r As Integer = CurrentPayGroup.IndexOfRole(sp.RoleType, useSubmit.Staff(EmpIndex).PayGroup)
 
@@ -146,6 +147,7 @@ Public Class clDB_Accrivia
                         ' the machine's regional date order does not change the result.
                         Dim dtStart As Date = Date.ParseExact(ThisDay.Date.ToString("dd/MM/yyyy") & " " & Convert.ToDateTime(sp.Span.StartTime.ToString(False, False)).ToString("HH:mm:ss"), "dd/MM/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                         Dim dtEnd As Date = Date.ParseExact(ThisDay.Date.ToString("dd/MM/yyyy") & " " & Convert.ToDateTime(sp.Span.EndTime.ToString(False, False)).ToString("HH:mm:ss"), "dd/MM/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
+                        If dtEnd <= dtStart Then dtEnd = dtEnd.AddDays(1)
 
                         ' Department is blank when departments are off or the split's department
                         ' is not listed. Otherwise it is the MYOB job, or the parallel job when
@@ -209,11 +211,10 @@ Public Class clDB_Accrivia
                             Case fg.Cols("Date").Index
                                 cellData = CDate(lineData(i))
                                 fg(s, i) = cellData
-                            ' Start and Finish are joined to the Date cell of the same row. That
-                            ' cell is filled first because Date sits to the left, so the column
-                            ' order must keep Date before Start and Finish.
+                            ' Start and Finish already hold the full date and time, so they are
+                            ' read back with the same pattern and culture they were written with.
                             Case fg.Cols("Start").Index, fg.Cols("Finish").Index
-                                cellData = CDate(Format(CDate(fg(s, "Date")), "dd/MM/yyyy") & " " & lineData(i))
+                                cellData = Date.ParseExact(lineData(i), "d/M/yyyy h:mm:ss tt", System.Globalization.CultureInfo.CurrentCulture)
                                 fg(s, i) = cellData
                             Case fg.Cols("Hours Worked").Index
                                 cellData = CSng(lineData(i))
@@ -223,7 +224,7 @@ Public Class clDB_Accrivia
                         End Select
                     Else
                         Select Case True
-                            ' This casts the value after "Company Name" on that line to a date,
+                            ' This casts the value after "Period End Date" on that line to a date,
                             ' matching the date format on column 1.
                             Case s = 2 And i = 1
                                 cellData = CDate(lineData(i))
