@@ -340,10 +340,10 @@ Partial Public Class clDB_Ascender
                             If col.isLeave Then
                               ' Extend the leave to the following days that also have hours
                               nextDay = dayIndex + 1
-                              ' The scan runs only when at least two days follow this one.
+                              ' The scan runs when at least one day follows this one.
                               ' Example: with 14 days, a leave that starts at index 12 gets
-                              ' nextDay 13, which is not below 13, so its payDate stays on day 12.
-                              If nextDay < useSubmit.Rows(iRow).Days.Count - 1 Then
+                              ' nextDay 13, which is below 14, so day 13 is checked.
+                              If nextDay < useSubmit.Rows(iRow).Days.Count Then
                                 For leaveDay As Integer = nextDay To useSubmit.Rows(iRow).Days.Count - 1
                                   dayHasHours = False
                                   For leaveSplit As Integer = 0 To useSubmit.Rows(iRow).Days(leaveDay).PaidSplits.Count - 1
@@ -377,17 +377,24 @@ Partial Public Class clDB_Ascender
               For adjCol As Integer = 0 To useSubmit.Columns.Count - 1
                 adjustment = useSubmit.Rows(iRow).Adjustments(adjCol)
                 adjColumn = useSubmit.Columns(adjCol)
-                If adjustment <> 0 Then
+                If adjustment <> 0 AndAlso adjColumn.ShowOnTimesheet AndAlso Not adjColumn.DoNotFeedToPayroll Then
                   adjPayCode = GetPayCategory(payGroup, RunningParallel, adjColumn.Name, useSubmit, staffIdx, adjColumn.NameOrAltBaseRate(), batch, currentPayGroup)
                   If adjPayCode <> "" Then
                     adjWage = AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(useSubmit.Columns(adjCol), customisedAward) * adjustment * useSubmit.Staff(staffIdx).BaseHourlyRate
-                    If totals.Count = 0 Then
-                      ' With no worked splits, the adjustment opens a total under the empty key,
+                    totalIndex = -1
+                    For t As Integer = 0 To totals.Count - 1
+                      If totals(t).PayCode = "" Then
+                        totalIndex = t
+                        Exit For
+                      End If
+                    Next
+                    If totalIndex = -1 Then
+                      ' With no total under the empty key, the adjustment opens one there,
                       ' so it gets the site's company file.
                       adjTotal = New PayCodeTotal("", adjPayCode, CDbl(adjustment * 60.0F), Math.Round(adjWage, 2), False, Now, Now, useSubmit.TimeSheetStartDate, 0)
                       totals.Add(adjTotal)
                     Else
-                      totals(0).AddOrMergeLine(adjPayCode, adjustment * 60.0F, Math.Round(adjWage, 2), False, Now, Now, useSubmit.TimeSheetStartDate, 0)
+                      totals(totalIndex).AddOrMergeLine(adjPayCode, adjustment * 60.0F, Math.Round(adjWage, 2), False, Now, Now, useSubmit.TimeSheetStartDate, 0)
                     End If
                   End If
                 End If
