@@ -191,16 +191,17 @@ Partial Public Class clDB_Ascender_FTP
 
         ' Connect raises an exception if the server cannot be reached or refuses the login, so the
         ' IsConnected test only guards the case where Connect returns without connecting.
-        Dim sftp As New Renci.SshNet.SftpClient(host, username, password)
-        sftp.Connect()
-        If sftp.IsConnected Then
-            Using stream As System.IO.Stream = System.IO.File.OpenRead(Path & "\" & FileName)
-                ' SFTP paths use forward slashes, so the remote folder from the string table is
-                ' joined with "/" rather than "\".
-                sftp.UploadFile(stream, serverdestination & "/" & FileName)
-            End Using
-            sftp.Disconnect()
-        End If
+        Using sftp As New Renci.SshNet.SftpClient(host, username, password)
+            sftp.Connect()
+            If sftp.IsConnected Then
+                Using stream As System.IO.Stream = System.IO.File.OpenRead(Path & "\" & FileName)
+                    ' SFTP paths use forward slashes, so the remote folder from the string table is
+                    ' joined with "/" rather than "\".
+                    sftp.UploadFile(stream, serverdestination & "/" & FileName)
+                End Using
+                sftp.Disconnect()
+            End If
+        End Using
 
     End Sub
 
@@ -336,10 +337,10 @@ Partial Public Class clDB_Ascender_FTP
                                         'Leave runs on while the following days have minutes in the same column
                                         If .isLeave Then
                                             NextDay = iDay + 1
-                                            ' The run is looked for only when at least two days
-                                            ' follow this one. When the next day is the last day
-                                            ' of the period, EndDate stays on the current day.
-                                            If NextDay < useSubmit.Rows(iRow).Days.Count - 1 Then
+                                            ' The run is looked for only when at least one day
+                                            ' follows this one. On the last day of the period,
+                                            ' EndDate stays on the current day.
+                                            If NextDay <= useSubmit.Rows(iRow).Days.Count - 1 Then
                                                 ' The run stops at the first following day with no
                                                 ' minutes in this column in any split. Example:
                                                 ' leave Mon, Tue and Thu gives Mon to Tue, and Thu
