@@ -396,7 +396,7 @@ Namespace WelroDex
             Dim intLastDay As Integer = -1
             Dim intDayCount As Integer = -1
             ' The scan covers 14 days when mblnUsingWeek2 is set, and only the first 7 otherwise.
-            ' mblnUsingWeek2 is copied from IsWeekly in Start_Next_Store, so that call has to come
+            ' mblnUsingWeek2 is the inverse of IsWeekly in Start_Next_Store, so that call has to come
             ' before Finish_Current_Store.
             Dim intLmit As Integer = CInt(IIf(UseWeek2, 13, 6))
 
@@ -477,7 +477,7 @@ Namespace WelroDex
 
             ' Sets how many days Finish_Current_Store scans when merging leave into one dated
             ' line.
-            mblnUsingWeek2 = IsWeekly
+            mblnUsingWeek2 = Not IsWeekly
 
             Return True
 
