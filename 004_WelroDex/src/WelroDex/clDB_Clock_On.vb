@@ -202,20 +202,20 @@ Public Class clDB_Clock_On
                                             ' Times are rebuilt on the calendar day of this column
                                             ' (period start plus day offset) from their HH:mm part
                                             ' only, so any date the split carried is discarded.
-                                            dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy") & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm"), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
-                                            dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy") & " " & Convert.ToDateTime(.PaidSplits(intSplitCount + 1).Span.EndTime.ToString(False, False)).ToString("HH:mm"), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+                                            dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+                                            dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount + 1).Span.EndTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
                                             intBreak1 = DateDiff(DateInterval.Minute _
                                                                                , Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)) _
                                                                                , Convert.ToDateTime(.PaidSplits(intSplitCount + 1).Span.StartTime.ToString(False, False)))
                                             blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2, intBreak1, intBreak2)
                                         Else
-                                            dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy") & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm"), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
-                                            dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy") & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)).ToString("HH:mm"), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+                                            dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+                                            dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
                                             blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2, intBreak1, intBreak2)
                                         End If
                                     Else
-                                        dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy") & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm"), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
-                                        dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy") & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)).ToString("HH:mm"), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+                                        dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+                                        dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
                                         blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2, intBreak1, intBreak2)
                                     End If
 
@@ -361,25 +361,27 @@ Public Class clDB_Clock_On
 
     ''' <summary>
     ''' Returns True only when the first shift ends on a later calendar date than it starts. Only
-    ''' then are the end time, the second shift's times and both break values rewritten. Otherwise
+    ''' then are the end time, the second shift's times and its break value rewritten. Otherwise
     ''' the ByRef values are left as passed and False is returned.
     ''' </summary>
     Private Function CheckSecondShift(ByVal datStartTime1 As DateTime, ByRef dtEndTime1 As DateTime, ByRef dtStartTime2 As DateTime, ByRef dtEndTime2 As DateTime, ByRef intBreak1 As Integer, ByRef intBreak2 As Integer) As Boolean
         'AUTOMATICALLY CREATE A SECOND SHIFT IF THE SHIFT ENDS ON A LATER DAY THAN IT STARTED
         Dim blCreate2ndShift As Boolean = False
 
+        ' An end before the start falls after midnight; an end at midnight itself stays on the
+        ' start day, so it makes no empty second shift.
+        If dtEndTime1 < datStartTime1 AndAlso dtEndTime1.TimeOfDay <> TimeSpan.Zero Then dtEndTime1 = dtEndTime1.AddDays(1)
         If Date.Compare(datStartTime1.Date, dtEndTime1.Date) >= 0 Then
             blCreate2ndShift = False
         Else
             Dim dtAdd1 As Date = dtEndTime1.AddDays(1)
-            dtEndTime1 = Date.ParseExact(CStr(New Date(dtEndTime1.Date.Year, dtEndTime1.Date.Month, dtEndTime1.Date.Day, 0, 0, 0)), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+            dtEndTime1 = New Date(dtEndTime1.Date.Year, dtEndTime1.Date.Month, dtEndTime1.Date.Day, 0, 0, 0)
 
             Dim dtNextDay As Date = dtEndTime1.AddDays(1)
-            dtStartTime2 = Date.ParseExact(CStr(New Date(dtNextDay.Date.Year, dtNextDay.Date.Month, dtNextDay.Date.Day, 0, 0, 0)), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
-            dtEndTime2 = Date.ParseExact(CStr(dtAdd1), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
+            dtStartTime2 = New Date(dtNextDay.Date.Year, dtNextDay.Date.Month, dtNextDay.Date.Day, 0, 0, 0)
+            dtEndTime2 = dtAdd1
 
-            intBreak1 = DateDiff(DateInterval.Minute, Convert.ToDateTime(dtEndTime1), Convert.ToDateTime(datStartTime1))
-            intBreak2 = DateDiff(DateInterval.Minute, Convert.ToDateTime(dtEndTime2), Convert.ToDateTime(dtStartTime2))
+            intBreak2 = 0
             blCreate2ndShift = True
         End If
         Return blCreate2ndShift
