@@ -9,8 +9,8 @@ Public Class clDB_Crystel_Payroll_CSV
     Implements PayrollExporter.IAppInfo
 
     ''' <summary>
-    ''' Per-store buffer holding staff with their timesheet lines, plus the period end date and
-    ''' output folder used to build the file path.
+    ''' Buffer holding every store's staff with their timesheet lines, plus the period end date
+    ''' and output folder used to build the file path.
     ''' </summary>
     Private Class StoreBatch
         Public Staff As List(Of StaffRecord2)
@@ -162,7 +162,7 @@ Public Class clDB_Crystel_Payroll_CSV
 
             With Me
 
-                result = "Employee,Date,Department,Hrs,Diff_Hrs,"
+                result = "Employee,Date,Department,Hrs,Diff_Hrs," & vbNewLine
                 result &= ""
                 result &= ""
 
@@ -214,9 +214,9 @@ Public Class clDB_Crystel_Payroll_CSV
 
             ' The name is "Payroll " plus the period end's month name and year. Append is False,
             ' so an existing file of that name is replaced, and each store finishing in the same
-            ' period overwrites the previous store's file. ASCII encoding writes characters
+            ' period rewrites the file with every store so far. ASCII encoding writes characters
             ' outside ASCII as "?".
-            My.Computer.FileSystem.WriteAllText(_batch._outputPath & "Payroll " & Format(_batch._periodEndDate, "MMMM yyyy") & ".csv", _batch.BuildExportText(), False, Text.Encoding.ASCII)
+            My.Computer.FileSystem.WriteAllText(System.IO.Path.Combine(_batch._outputPath, "Payroll " & Format(_batch._periodEndDate, "MMMM yyyy") & ".csv"), _batch.BuildExportText(), False, Text.Encoding.ASCII)
         Catch ex As Exception
             ' Any failure in building or writing is reported through outError and False rather
             ' than thrown.
@@ -295,9 +295,8 @@ Public Class clDB_Crystel_Payroll_CSV
 
     End Sub
     Public Function Start_Next_Store(ByVal SiteName As String, ByVal PayrollFormat As modEnums.enmPayrollFormat, ByVal Mappings As clGlobalSettings.MyobSettings, ByVal payUse As clGroups.clPayGroup, ByVal FileName As String, ByVal UserID As String, ByVal Password As String, ByVal IsWeekly As Boolean, ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Start_Next_Store
-        ' Each store starts with an empty staff list, so the file holds only the current store's
-        ' lines.
-        _batch.Staff = New List(Of StoreBatch.StaffRecord2)
+        ' Staff from earlier stores are kept, so the period's file holds every store's lines.
+        If _batch.Staff Is Nothing Then _batch.Staff = New List(Of StoreBatch.StaffRecord2)
 
         Return True
 
