@@ -284,10 +284,10 @@ Public Class clDB_DataPay
 
         Try
             ' The file name is the cleaned pay group name, a space, and the timesheet start date
-            ' plus 13 days when fortnightly or 7 days otherwise. Example: a start on day 1 gives
-            ' day 14 fortnightly, or day 8 weekly. ASCII encoding turns any non-ASCII character
+            ' plus 13 days when fortnightly or 6 days otherwise. Example: a start on day 1 gives
+            ' day 14 fortnightly, or day 7 weekly. ASCII encoding turns any non-ASCII character
             ' into "?".
-            My.Computer.FileSystem.WriteAllText(SystemDBData.FolderPath & "\" & CleanName(SystemDBData.FileName) & " " & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 7)), "yyyy-MM-dd") & ".csv",
+            My.Computer.FileSystem.WriteAllText(SystemDBData.FolderPath & "\" & CleanName(SystemDBData.FileName) & " " & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "yyyy-MM-dd") & ".csv",
                                         SystemDBData.BuildFileContent, False, System.Text.Encoding.ASCII)
         Catch ex As Exception
             ' Any failure to build or write the file is returned as its message instead of being
