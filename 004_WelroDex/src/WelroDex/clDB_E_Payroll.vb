@@ -133,10 +133,13 @@ Public Class clDB_E_Payroll
             ' overwrites an earlier file for the same site and period. ASCII encoding writes any
             ' non-ASCII character as '?'.
             My.Computer.FileSystem.WriteAllText(timesheetFolder & "STD_TB" & FullSiteName & "_" & Format(_store._periodEndDate, "yyyy-MM-dd") & ".csv", _store.BuildSummary, False, System.Text.Encoding.ASCII)
-            ' Groups are cleared only after the write succeeds, so the next site starts empty.
-            _store._payCodeGroups.Clear()
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(_ownerForm, "Failed to write Standard Timesheet file: " & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            outError = "Failed to write Standard Timesheet file: " & ex.Message
+            Return False
+        Finally
+            ' Groups are cleared whether or not the write succeeds, so the next site starts empty.
+            _store._payCodeGroups.Clear()
         End Try
         Return True
     End Function
@@ -170,13 +173,13 @@ Public Class clDB_E_Payroll
         Return True
     End Function
     Public Function Write_Timesheet(RegisteredLicensee As String, RegisteredStore As String, PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, StaffEnt As ObsaTo.Core.StaffListItem, payDetUse As ObsaTo.Core.PayDetails, Rate As Single, Multiplier As Single, FixedRate As Single, EmpRecID As String, PayrollCategory As String, timesheetDate As Date, Hours As Single, ColumnNameOrAlias As String, ColumnName As String, PayrollCodeFromBackEnd As String, Department As String, Allowance As String, Job1 As String, Job2 As String, ReallocatedFrom As String, ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Write_Timesheet
-        Dim groupIndex As Integer = _store.FindGroupIndex(StaffEnt.Code, StaffEnt.ExternalPayrollCode)
         ' Trim makes a payroll number of only spaces count as missing. The hours are then not
         ' recorded, and the reason goes back through outError.
         If StaffEnt.ExternalPayrollCode.Trim = "" Then
             outError = "Staff member " & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName("", StaffEnt, True, False, False, True, False, False, False, False) & " does not have a Payroll Number in BridaTo Cloud Roster."
             Return False
         End If
+        Dim groupIndex As Integer = _store.FindGroupIndex(StaffEnt.Code, StaffEnt.ExternalPayrollCode)
         _lastJob = Job1
         ' The pay category stored is the back-end payroll code, not the column name or alias.
         _store._payCodeGroups(groupIndex).AddHours(PayrollCodeFromBackEnd, Job1, Hours, StaffEnt.ExternalPayrollCode, Rate)
