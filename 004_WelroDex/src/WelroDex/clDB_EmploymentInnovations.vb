@@ -125,16 +125,17 @@ Public Class clDB_EmploymentInnovations
 
                                             Dim useDataText As String = ""
 
-                                            If useSubmit.Rows(Rw).Days(Dy).GetSplitColumnMinutes(Col, "") / 60 < 0 Then
-                                                If dataText <> "" Then dataText &= ", "
+                                            If useSubmit.Rows(Rw).Days(Dy).GetSplitColumnMinutes(Col, "") / 60 <> 0 Then
+                                                If dataText <> "" Then dataText &= vbCrLf
                                             End If
 
                                             If usedDepartmentsToday.Count = 0 Then
                                                 dataText &= GetDetailData(useSubmit, RunningParallel, Mappings, Rw, Dy, Col, "", IndEmp, payUseForEmp, SiteName, UseBatch, SeparatePayrollForMainSite, Departments, dtStart, payUse)
                                             Else
                                                 For lp As Integer = 0 To usedDepartmentsToday.Count - 1
-                                                    If useDataText <> "" Then useDataText &= ", "
-                                                    useDataText &= GetDetailData(useSubmit, RunningParallel, Mappings, Rw, Dy, Col, usedDepartmentsToday(lp), IndEmp, payUseForEmp, SiteName, UseBatch, SeparatePayrollForMainSite, Departments, dtStart, payUse)
+                                                    Dim deptText As String = GetDetailData(useSubmit, RunningParallel, Mappings, Rw, Dy, Col, usedDepartmentsToday(lp), IndEmp, payUseForEmp, SiteName, UseBatch, SeparatePayrollForMainSite, Departments, dtStart, payUse)
+                                                    If useDataText <> "" AndAlso deptText <> "" Then useDataText &= vbCrLf
+                                                    useDataText &= deptText
                                                 Next
                                                 dataText &= useDataText
                                             End If
@@ -149,7 +150,7 @@ Public Class clDB_EmploymentInnovations
             End If
         Next
 
-        CSVText &= dataText
+        CSVText &= vbCrLf & dataText
 
         If Path.Substring(Path.Length - 1) <> "\" Then Path &= "\"
 
@@ -180,9 +181,11 @@ Public Class clDB_EmploymentInnovations
         Dim useDataText As String = ""
 
         ' Start and end times come from the first and last paid splits of the day, so any breaks
-        ' between splits are not shown. Both times are placed on the roster day's own date.
+        ' between splits are not shown. The start time is placed on the roster day's own date, and
+        ' an end time earlier than the start is moved to the following day.
         Dim dtStartTime As Date = DateTime.ParseExact(dtStart.Date.ToString("dd/MM/yyyy") & " " & Convert.ToDateTime(useSubmit.Rows(Rw).Days(Dy).PaidSplits(0).Span.StartTime.ToString(False, False)).ToString("hh:mm tt"), "dd/MM/yyyy hh:mm tt", System.Globalization.CultureInfo.InvariantCulture)
         Dim dtEndTime As Date = DateTime.ParseExact(dtStart.Date.ToString("dd/MM/yyyy") & " " & Convert.ToDateTime(useSubmit.Rows(Rw).Days(Dy).PaidSplits(useSubmit.Rows(Rw).Days(Dy).PaidSplits.Count - 1).Span.EndTime.ToString(False, False)).ToString("hh:mm tt"), "dd/MM/yyyy hh:mm tt", System.Globalization.CultureInfo.InvariantCulture)
+        If dtEndTime < dtStartTime Then dtEndTime = dtEndTime.AddDays(1)
 
         Dim dblHours As Single = useSubmit.Rows(Rw).Days(Dy).GetSplitColumnMinutes(Col, SplitDepartment) / 60
         ' A column with no minutes for this department produces no text. The caller only adds a
