@@ -139,8 +139,9 @@ Public Class clDB_FlareHR : Implements PayrollExporter.IAppInfo
                                         StrTxt += GetTimesheetRow(useSubmit, RunningParallel, Mappings, I, J, K, "", StaffIndex, PayGroup, SiteName, PayGroupBatch, SeparatePayrollForMainSite, Departments, WhatDate, PayGroupsUse)
                                     Else
                                         For L = 0 To DayDepartments.Count - 1
-                                            If Text <> "" Then Text += vbCrLf
-                                            Text += GetTimesheetRow(useSubmit, RunningParallel, Mappings, I, J, K, DayDepartments(L), StaffIndex, PayGroup, SiteName, PayGroupBatch, SeparatePayrollForMainSite, Departments, WhatDate, PayGroupsUse)
+                                            Dim Row As String = GetTimesheetRow(useSubmit, RunningParallel, Mappings, I, J, K, DayDepartments(L), StaffIndex, PayGroup, SiteName, PayGroupBatch, SeparatePayrollForMainSite, Departments, WhatDate, PayGroupsUse)
+                                            If Text <> "" AndAlso Row <> "" Then Text += vbCrLf
+                                            Text += Row
                                         Next
                                         StrTxt += Text
                                     End If
