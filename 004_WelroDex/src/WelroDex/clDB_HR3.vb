@@ -327,10 +327,9 @@ Public Class clDB_HR3
 
             Dim RosterPayrun As New _comodHR3.PayRuns With {.Description = "Roster_" & FullSiteName & "_" & StartDate.ToString("yyyyMMdd")}
 
-            ' The end is rebuilt from GarviDex.FortnightlyTimesheet, not IsWeekly, so it equals the
-            ' period end only when the two settings agree. The yyyy-MM-dd round trip keeps only
-            ' the date.
-            RosterPayrun.PeriodEnd = CDate(StartDate.AddDays(If(GarviDex.FortnightlyTimesheet, 13, 6)).ToString("yyyy-MM-dd"))
+            ' The end is rebuilt from IsWeekly, so it equals the period end. The yyyy-MM-dd round
+            ' trip keeps only the date.
+            RosterPayrun.PeriodEnd = CDate(StartDate.AddDays(If(Me.IsWeekly, 6, 13)).ToString("yyyy-MM-dd"))
             ' When each employee is posted on their own, every pay run holds one employee.
             RosterPayrun.NoofEmps = If(Mappings.CreateXeroEntriesIndividually, 1, Me.EmpLines.Count)
             ' The whole payload is built up in DataLines(0). The header starts it, and each record
@@ -338,7 +337,7 @@ Public Class clDB_HR3
             RosterPayrun.DataLines.Add(MainHeaderRecord)
 
             Dim DestimedTimesheet As New _comodHR3.Timesheet
-            DestimedTimesheet.weekending = CDate(StartDate.AddDays(If(GarviDex.FortnightlyTimesheet, 13, 6)).ToString("yyyy-MM-dd"))
+            DestimedTimesheet.weekending = CDate(StartDate.AddDays(If(Me.IsWeekly, 6, 13)).ToString("yyyy-MM-dd"))
             DestimedTimesheet.Notes = "Export"
 
             ' This heading is written only when the allocation file is created, not when appending
@@ -671,12 +670,18 @@ Public Class clDB_HR3
 
                 Else
                     MessageBox.Show(Form, strError, "WageLoch API")
+                    Form.UseWaitCursor = False
+                    Form.Enabled = True
                     Return False
                 End If
             Else
+                Form.UseWaitCursor = False
+                Form.Enabled = True
                 Return False
             End If
         Else
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             Return False
         End If
 
