@@ -102,7 +102,7 @@ Public Class clDB_HR3_Text_File
                             _lines(I)._jobName & "," & _
                             CStr(_lines(I)._hours) & "," & _
                             If(LineRate <= 0, "", Format(LineRate, StringTable.StringTable.GetMessageText(142950))) & "," & _
-                            If(_lines(I)._hasDateRange, _lines(I)._startDate.ToString("yyyy-MM-dd") & "," & _lines(I)._endDate.ToString("yyyy-MM-dd") & ",", ",")
+                            If(_lines(I)._hasDateRange, _lines(I)._startDate.ToString("yyyy-MM-dd") & "," & _lines(I)._endDate.ToString("yyyy-MM-dd") & ",", ",,")
                         Result = Result & vbCrLf
                     Next
                 End If
