@@ -19,7 +19,7 @@ Public Class clDB_IPayroll
         Public FullName As String
         Public ExternalPayrollCode As String
         Public BaseHourlyRate As Single
-        Public Map As List(Of clEntries)
+        Public Map As List(Of clEntries) = New List(Of clEntries)
 
         ''' <summary>
         ''' Adds hours to this employee's entries. Entries with the same pay category and cost
@@ -261,7 +261,7 @@ Public Class clDB_IPayroll
         If GetCompanyFileForMapping(Form, Mappings, SiteName, comFile) = False Then
             Return False
         Else
-            _comodIPayroll.SetCompanyInfo(SiteName, comFile, Me.UserID, APIPwd, _comodFiles.GlobalSettings.MYOB.AllocTSToDay = False)
+            outError = _comodIPayroll.SetCompanyInfo(SiteName, comFile, Me.UserID, APIPwd, _comodFiles.GlobalSettings.MYOB.AllocTSToDay = False)
             If outError <> "" Then Return False
             If _comodIPayroll.GetEmployees(Form, EmpInfos, outError) = False Then Return False
             If _comodIPayroll.GetPayCats(Form, clsPayCats, outError) = False Then
@@ -368,17 +368,17 @@ Public Class clDB_IPayroll
         Me.UserID = UserID : APIPwd = Password
         Dim outError As String = "" : Dim FullSiteName As String = ""
         If GetCompanyFileForMapping(Form, Mappings, SiteName, FullSiteName) = False Then
-            RefreshTimesheetColumnCodeList = False : Exit Function
+            Form.UseWaitCursor = False : Form.Enabled = True : RefreshTimesheetColumnCodeList = False : Exit Function
         Else
             outError = _comodIPayroll.SetCompanyInfo(SiteName, FullSiteName, Me.UserID, APIPwd, _comodFiles.GlobalSettings.MYOB.AllocTSToDay = False)
             If outError = "" Then
                 outPayCats = New List(Of Xero.modXero.clsPayCat)
                 If _comodIPayroll.GetPayCats(Form, outPayCats, outError) = False Then
                     MessageBox.Show(Form, outError, "Pay Codes Error")
-                    RefreshTimesheetColumnCodeList = False : Exit Function
+                    Form.UseWaitCursor = False : Form.Enabled = True : RefreshTimesheetColumnCodeList = False : Exit Function
                 End If
             Else
-                RefreshTimesheetColumnCodeList = False : Exit Function
+                Form.UseWaitCursor = False : Form.Enabled = True : RefreshTimesheetColumnCodeList = False : Exit Function
             End If
         End If
         Form.UseWaitCursor = False
@@ -503,6 +503,7 @@ STORE_SWITCH_BY_BATCH_NAME_TESTS:
         RefreshAccrualsList = True : Exit Function
 
 RETURN_FALSE:
+        Form.UseWaitCursor = False : Form.Enabled = True
         Return False
 
     End Function
