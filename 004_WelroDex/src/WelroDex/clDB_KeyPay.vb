@@ -401,7 +401,8 @@ ErrorExit:
             ' Takes the number between the second "[" and the next "]" as an index into the posted
             ' batch. For example, "x [a] y [3] z" splits into "x ", "a] y " and "3] z", which
             ' gives 3.
-            eUnits = CInt(split(2).Substring(0, split(2).IndexOf("]")))
+            eUnits = -1
+            If split.Length > 2 AndAlso split(2).Contains("]") AndAlso Not Integer.TryParse(split(2).Substring(0, split(2).IndexOf("]")), eUnits) Then eUnits = -1
 
             ' The index is only checked against the batch just posted. When entries are created
             ' individually, that batch holds only the current employee's timesheets.
@@ -650,6 +651,8 @@ ShowErrorExit:
         MessageBox.modMessageBox.Show(Form, outError, "KeyPay")
 
 ErrorExit:
+        Form.UseWaitCursor = False
+        Form.Enabled = True
         Return False
 
     End Function
@@ -810,6 +813,12 @@ ErrorExit:
 
         If Me.GetCompanyFileForMapping(Form, Mappings, SiteName, CoFile) = False Then GoTo ErrorExit
 
+        outError = SetCompanyInfo(Form, Me.UserID, CoFile, Mappings.UseManualXeroAuth)
+
+        If outError <> "" Then
+            GoTo ErrorExit
+        End If
+
         ' Leave categories are appended to outAccruals, so entries already in the list are kept.
         If WelroDex.KeyPay.modKeyPay.GetLeaveCats(Form, outAccruals, outError) = False Then
             MessageBox.modMessageBox.Show(Form, outError, "KeyPay")
@@ -823,6 +832,8 @@ ErrorExit:
 
 ErrorExit:
 
+        Form.UseWaitCursor = False
+        Form.Enabled = True
         Return False
 
     End Function
