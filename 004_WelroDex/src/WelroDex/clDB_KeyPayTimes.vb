@@ -169,33 +169,33 @@ Public Class clDB_KeyPayTimes
                                             If wdtDateFrom.Date > wdtNewDate Then
                                                 If wSplitIndex > 0 Then
                                                     Dim wPrevSplit As clSubmitted.clPaidSplit = useSubmit.Rows(wSubIndex).Days(wintStartDay).PaidSplits(wSplitIndex - 1)
-                                                    ' When this split's end matches the previous split's
-                                                    ' start and department, role and allowance all
+                                                    ' When this split's start matches the previous split's
+                                                    ' end and department, role and allowance all
                                                     ' agree, the previous split absorbs this one. Its
                                                     ' EndTime is extended and this split is removed, so
                                                     ' only one timesheet is sent for the pair.
-                                                    If .Span.EndTime = wPrevSplit.Span.StartTime Then
+                                                    If wPrevSplit.Span.EndTime = .Span.StartTime Then
                                                         If .Department = wPrevSplit.Department AndAlso .RoleType = wPrevSplit.RoleType AndAlso .AllowanceName = wPrevSplit.AllowanceName Then
                                                             wPrevSplit.Span.EndTime = .Span.EndTime
                                                             useSubmit.Rows(wSubIndex).Days(wintStartDay).PaidSplits.RemoveAt(wSplitIndex)
                                                         Else
                                                             wblnFoundLong = True
-                                                            ' Keeps the earliest post-midnight start found
+                                                            ' Keeps the latest post-midnight start found
                                                             ' across all staff. It becomes the request's toDate
                                                             ' in place of the period end.
-                                                            If wdtNewDateLong > wdtDateFrom Then
+                                                            If wdtNewDateLong < wdtDateFrom Then
                                                                 wdtNewDateLong = wdtDateFrom
                                                             End If
                                                         End If
                                                     Else
                                                         wblnFoundLong = True
-                                                        If wdtNewDateLong > wdtDateFrom Then
+                                                        If wdtNewDateLong < wdtDateFrom Then
                                                             wdtNewDateLong = wdtDateFrom
                                                         End If
                                                     End If
                                                 ElseIf useSubmit.Rows(wSubIndex).Days(wintStartDay).PaidSplits.Count = 1 Then
                                                     wblnFoundLong = True
-                                                    If wdtNewDateLong > wdtDateFrom Then
+                                                    If wdtNewDateLong < wdtDateFrom Then
                                                         wdtNewDateLong = wdtDateFrom
                                                     End If
                                                 End If
@@ -331,10 +331,10 @@ Public Class clDB_KeyPayTimes
                                             wStartTime = CDate(wdtDateFrom.ToString("yyyy/MM/dd HH:mm"))
                                             wEndTime = CDate(wdtDateTo.ToString("yyyy/MM/dd HH:mm"))
 
-                                            ' Only the date part of the start and end is put on
-                                            ' the timesheet, not the time of day.
-                                            wTimesheet.startTime = wStartTime.ToString("yyyy-MM-dd")
-                                            wTimesheet.endTime = wEndTime.ToString("yyyy-MM-dd")
+                                            ' The start and end are put on the timesheet with
+                                            ' their date and time of day.
+                                            wTimesheet.startTime = wStartTime.ToString("yyyy-MM-dd'T'HH':'mm':'ss")
+                                            wTimesheet.endTime = wEndTime.ToString("yyyy-MM-dd'T'HH':'mm':'ss")
 
                                             ' units and rate are sent as zero. The service is left
                                             ' to take hours from the start and end, and the rate
@@ -581,7 +581,7 @@ Public Class clDB_KeyPayTimes
 
     ''' <summary>
     ''' Disables the form and shows a wait cursor while the service is queried. The cursor and form
-    ''' are restored on the success path.
+    ''' are restored on every path.
     ''' </summary>
     Public Function RefreshTimesheetColumnCodeList(Form As Form, PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, UserID As String, Password As String, SiteName As String, ByRef outPayCats As List(Of modXero.clsPayCat), ByRef outTrackCats As List(Of modXero.clsPayCat)) As Boolean Implements PayrollExporter.IAppInfo.RefreshTimesheetColumnCodeList
 
@@ -599,6 +599,8 @@ Public Class clDB_KeyPayTimes
         wstrSelectedDataBase = ""
 
         If Not GetCompanyFileForMapping(Form, Mappings, SiteName, wstrSelectedDataBase) Then
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             Return False
         End If
 
@@ -607,6 +609,8 @@ Public Class clDB_KeyPayTimes
         If wstrError = "" Then
             'Company file name entry ok
         Else
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             Return False
         End If
 
@@ -625,6 +629,8 @@ Public Class clDB_KeyPayTimes
 
 ErrorExit:
 
+        Form.UseWaitCursor = False
+        Form.Enabled = True
         MessageBox.modMessageBox.Show(Form, wstrError, "ARC")
         Return False
 
@@ -784,7 +790,14 @@ GetDefaultCoFile:
         wstrSelectedDataBase = ""
 
         If Not GetCompanyFileForMapping(Form, Mappings, SiteName, wstrSelectedDataBase) Then
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             Return False
+        End If
+
+        wstrError = KeyPay.modKeyPay.SetCompanyInfo(Form, gUserID, wstrSelectedDataBase, Mappings.UseManualXeroAuth)
+        If wstrError <> "" Then
+            GoTo ErrorExit
         End If
 
         ' Loads the service's leave categories into outAccruals as the accrual list.
@@ -798,6 +811,8 @@ GetDefaultCoFile:
 
 ErrorExit:
 
+        Form.UseWaitCursor = False
+        Form.Enabled = True
         MessageBox.modMessageBox.Show(Form, wstrError, "ARC")
         Return False
 
