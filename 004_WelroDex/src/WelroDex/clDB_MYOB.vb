@@ -225,7 +225,7 @@ Public Class clDB_MYOB
             tp = "Currently at maximum number of concurrent instances, please try again later..."
         ElseIf ex.Message.ToUpper.Contains("MULTIPLE OPEN DATASETS") Then
             tp = "Try restarting Premier to clear the problem: " & ex.Message
-        ElseIf ex.Message.ToUpper.Contains("CONV") Then
+        ElseIf Not TypeOf ex Is InvalidCastException AndAlso ex.Message.ToUpper.Contains("CONV") Then
             tp = "The database version needs converting prior to the license update. Please execute an update via the NLInstaller tool, " &
                     "or contact your support agent for assistance."
         Else
@@ -323,7 +323,7 @@ Public Class clDB_MYOB
         tp = tp & ", [Entered], [Source], [Licensee], [Store]) Values ('" & esc(StaffEnt.Surname) & "'"
         tp = tp & ", '" & esc(StaffEnt.FirstName) & "', '" & esc(PayrollCategory) & "', '"
         tp = tp & Format(TimesheetDate, "yyyy-MM-dd") & "', "
-        tp &= Hours.ToString
+        tp &= Hours.ToString(System.Globalization.CultureInfo.InvariantCulture)
         If Job1 <> "" Then
             tp = tp & ", '" & esc(Job1) & "'"
         End If
