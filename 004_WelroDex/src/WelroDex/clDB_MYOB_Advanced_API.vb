@@ -298,7 +298,7 @@ Public Class clDB_MYOB_Advanced_API
         End If
 
         If Job2Code <> "" AndAlso outJob2ID = "" Then
-            outError = Global.StringTable.StringTable.GetMessageText(156570) & Job1Code & Global.StringTable.StringTable.GetMessageText(156362) & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName("", StaffEnt, False, True, False, True, False, False, False, False) & Global.StringTable.StringTable.GetMessageText(156396)
+            outError = Global.StringTable.StringTable.GetMessageText(156570) & Job2Code & Global.StringTable.StringTable.GetMessageText(156362) & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName("", StaffEnt, False, True, False, True, False, False, False, False) & Global.StringTable.StringTable.GetMessageText(156396)
             Return False
         End If
 
@@ -426,7 +426,9 @@ Public Class clDB_MYOB_Advanced_API
                                             ' updated.
                                             If Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).HourlyRate.value <> useSubmit.Staff(useIndex).BaseHourlyRate Then
                                                 Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).HourlyRate.value = useSubmit.Staff(useIndex).BaseHourlyRate
-                                                Call _comodMYOB_Advanced_API.UpdateEmployeePayDetails(Me.Parent_Form, Me.AdvancedOptions.URL, Me.AdvancedOptions.ClientId, Me.AdvancedOptions.ClientSecret, JSONUtils.JSON_Serialise(Me.EmpDetails.EmployeePayDetails(cnt2)), outError)
+                                                If _comodMYOB_Advanced_API.UpdateEmployeePayDetails(Me.Parent_Form, Me.AdvancedOptions.URL, Me.AdvancedOptions.ClientId, Me.AdvancedOptions.ClientSecret, JSONUtils.JSON_Serialise(Me.EmpDetails.EmployeePayDetails(cnt2)), outError) = False Then
+                                                    Return False
+                                                End If
                                                 Exit For
                                             End If
                                         End If
@@ -664,12 +666,16 @@ Public Class clDB_MYOB_Advanced_API
         Dim FullSiteName As String = ""
         Dim userLastUpdated As String = ""
         If Not DialogLauncher.PayrollDatabaseFactory.TryResolveMyobCompany(Form, Mappings, SiteName, FullSiteName, userLastUpdated, False, False, AdvancedOptions) Then
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             Return False
         End If
 
         Dim outError As String = ""
 
         If _comodMYOB_Advanced_API.GetPayItems(Form, AdvancedOptions.URL, AdvancedOptions.ClientId, AdvancedOptions.ClientSecret, outPayCats, outError) = False Then
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             MessageBox.modMessageBox.Show(Form, outError, My.Application.Info.AssemblyName)
             Return False
         End If
@@ -722,12 +728,16 @@ Public Class clDB_MYOB_Advanced_API
         Dim AdvancedOptions As New clGlobalSettings.MyobSettings.clMYOBAdvanced
         Dim userLastUpdated As String = ""
         If Not DialogLauncher.PayrollDatabaseFactory.TryResolveMyobCompany(Form, Mappings, SiteName, FullSiteName, userLastUpdated, False, False, AdvancedOptions) Then
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             Return False
         End If
 
         Dim outError As String = ""
 
         If _comodMYOB_Advanced_API.GetEntitlements(Form, AdvancedOptions.URL, AdvancedOptions.ClientId, AdvancedOptions.ClientSecret, outAccruals, outError) = False Then
+            Form.UseWaitCursor = False
+            Form.Enabled = True
             MessageBox.modMessageBox.Show(Form, outError, My.Application.Info.AssemblyName)
             Return False
         End If
