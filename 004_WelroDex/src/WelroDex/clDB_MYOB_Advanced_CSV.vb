@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports C1.Win.C1FlexGrid
 
 Imports WelroDex.StaffUtilsv2_0._StaffListItem
@@ -105,7 +106,7 @@ Public Class clDB_MYOB_Advanced_CSV
 						Result &= modZalnoRa._DB_LINE_DELIMITER
 					End If
 
-					Result &= PayrollCode & "," & FullName & "," & Lines(I).Job & "," & Lines(I).Category & "," & Lines(I).Date.ToString("dd/MM/yyyy") & "," & Format(Lines(I).Hours, "0.00,," & PayrollCode & "," & FullName & "," & Lines(I).Job & "," & Lines(I).Category & "," & CStr(pPeriodEndDate) & ",")
+					Result &= PayrollCode & "," & FullName.Replace(",", " ") & "," & Lines(I).Job & "," & Lines(I).Category & "," & Lines(I).Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & "," & Format(Lines(I).Hours, "0.00") & ",," & PayrollCode & "," & FullName.Replace(",", " ") & "," & Lines(I).Job & "," & Lines(I).Category & "," & pPeriodEndDate.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & ","
 				Next
 
 				Return Result
@@ -128,8 +129,8 @@ Public Class clDB_MYOB_Advanced_CSV
 	End Class
 
 	''' <summary>
-	''' One batch lives as long as this exporter. Nothing in this class clears StaffEntries between
-	''' stores, so each file written includes every staff entry added so far.
+	''' One batch lives as long as this exporter. StaffEntries is cleared once each store has been
+	''' written, so each file holds only that store's entries.
 	''' </summary>
 	Private OS As ExportBatch
 
@@ -192,12 +193,16 @@ Public Class clDB_MYOB_Advanced_CSV
 
 		OS.CompanyFile = CompanyFile
 
-		' A failure while writing is shown to the user here and does not fail the store. The
-		' method returns True either way.
+		' A failure while writing is shown to the user here and fails the store. The batch is
+		' emptied either way.
 		Try
 			Write_Timesheets()
 		Catch ex As Exception
 			MessageDialogs.MessageBoxCompat.ShowMessage(parentForm, "Error while writing file : " & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+			outError = "Error while writing file : " & ex.Message
+			Return False
+		Finally
+			OS.StaffEntries.Clear()
 		End Try
 
 		Return True
@@ -276,7 +281,11 @@ Public Class clDB_MYOB_Advanced_CSV
 			ColIdx = 0
 
 			While ColIdx <= EndColIdx
-				DataGrid(LineIdx, ColIdx) = Line(ColIdx)
+				If ColIdx = 4 OrElse ColIdx = 11 Then
+					DataGrid(LineIdx, ColIdx) = Date.ParseExact(Line(ColIdx), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+				Else
+					DataGrid(LineIdx, ColIdx) = Line(ColIdx)
+				End If
 
 				ColIdx += 1
 			End While
@@ -386,10 +395,9 @@ Public Class clDB_MYOB_Advanced_CSV
 		Success = True
 
 		Try
-			' CInt throws on text that is not a number or is outside the Int32 range, which is
-			' what rejects the code here. The converted value is discarded, and text such as
-			' "12.4" converts without throwing, so it passes.
-			Dim EmpID As String = CStr(CInt(StaffEnt.ExternalPayrollCode))
+			' Integer.Parse throws on text that is not a whole number or is outside the Int32
+			' range, which is what rejects the code here. The converted value is discarded.
+			Dim EmpID As String = CStr(Integer.Parse(StaffEnt.ExternalPayrollCode))
 		Catch ex As Exception
 			Success = False
 		End Try
