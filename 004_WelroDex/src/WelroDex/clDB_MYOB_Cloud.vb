@@ -49,7 +49,7 @@ Namespace WelroDex
                 Public Hours(13) As Single
                 Public Overrides Function ToString() As String
                     ' The job part is left out when there is no job name.
-                    Return PayrollCategoryName & "|" & PayrollCategoryUID.ToString & "|" & If(JobName = "", "", JobName & "|" & JobUID.ToString & "|")
+                    Return PayrollCategoryName & "|" & PayrollCategoryUID.ToString & "|" & If(JobName = "", "", JobName & "|" & Convert.ToString(JobUID) & "|")
                 End Function
             End Class
             Public Overrides Function ToString() As String
@@ -337,6 +337,7 @@ Namespace WelroDex
 
         Public Function Start_Next_Store(ByVal SiteName As String, ByVal PayrollFormat As modEnums.enmPayrollFormat, ByVal Mappings As clGlobalSettings.MyobSettings, ByVal payUse As clGroups.clPayGroup, ByVal FileName As String, ByVal UserID As String, ByVal Password As String, ByVal IsWeekly As Boolean, ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Start_Next_Store
             Me.IsWeekly = IsWeekly
+            Me.EmpLines.Clear()
             CurrentSiteName = SiteName
             ' Login details are set again for every store before its company file is selected.
             MYOB.modMYOBAPI.SetLoginDetails(frmOwner, PayrollFormat, GetMyMYOBEmailForPayrollSystem(Mappings), GetMyMYOBPasswordForPayrollSystem(Mappings), Mappings.UseMYOBCloud, Mappings.UseManualXeroAuth, Mappings.EnableTimeout, Mappings.RequestTimeoutSeconds, Mappings.RemoteIPAddress)
@@ -615,12 +616,13 @@ Namespace WelroDex
             Dim MYOBEmail As String = GetMyMYOBEmailForPayrollSystem(Mappings)
             Dim MYOBPassword As String = GetMyMYOBPasswordForPayrollSystem(Mappings)
             If Mappings.PromptCred Then
-                Dim frm As New frmPromptCred(PayrollFormat)
-                frm.ShowDialog(Form)
-                ' A cancelled credential prompt returns False without showing a message.
-                If frm.retCancelled Then Return False
-                UserID = frm.retUserID
-                Password = frm.retPassword
+                Using frm As New frmPromptCred(PayrollFormat)
+                    frm.ShowDialog(Form)
+                    ' A cancelled credential prompt returns False without showing a message.
+                    If frm.retCancelled Then Return False
+                    UserID = frm.retUserID
+                    Password = frm.retPassword
+                End Using
             End If
 
             Dim FileName As String = ""
