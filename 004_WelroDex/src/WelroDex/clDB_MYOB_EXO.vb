@@ -249,12 +249,6 @@ Public Class clDB_MYOB_EXO
         Dim CodeLetters_ As String
         Dim CheckCode_ As String
 
-        ' FindStaffIndex passes ExternalPayrollCode in as EmployeeName, so the first field of
-        ' every output line is the external payroll code. This lookup runs before the checks
-        ' below, so a rejected staff member still leaves a record with no timesheets, and
-        ' BuildSummary turns that record into an empty line.
-        idx2_ = _storeBatch.FindStaffIndex(StaffEnt.Code, StaffEnt.ExternalPayrollCode)
-
         ' ----- The employee must have an external payroll code.
         If StaffEnt.ExternalPayrollCode.Trim = "" Then
             outError = StringTable.StringTable.GetMessageText(158982) & WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName("", StaffEnt, True, False, False, True, False, False, False, False) & StringTable.StringTable.GetMessageText(130512)
@@ -277,6 +271,11 @@ Public Class clDB_MYOB_EXO
             Return False
         End If
         ' ============================================================================================================================================================================================================
+
+        ' FindStaffIndex passes ExternalPayrollCode in as EmployeeName, so the first field of
+        ' every output line is the external payroll code. This lookup runs after the checks
+        ' above, so a rejected staff member leaves no record.
+        idx2_ = _storeBatch.FindStaffIndex(StaffEnt.Code, StaffEnt.ExternalPayrollCode)
 
         Dim SingleLetter_ = PayrollCategory
 
@@ -456,11 +455,11 @@ Public Class clDB_MYOB_EXO
     '
     Private Class StoreBatch
         '
-        Public LeaveRoles As List(Of String)       ' (The Holiday/Absence Allowances.)
+        Public LeaveRoles As New List(Of String)       ' (The Holiday/Absence Allowances.)
         '
         ' ----- Employees.
         '
-        Public Staff As List(Of StaffRecord2)
+        Public Staff As New List(Of StaffRecord2)
         Public PeriodEndDate As Date
 
         Public Function FindStaffIndex(ByVal EmpCode As String _
