@@ -117,17 +117,17 @@ Public Class clDB_Meridian
 
           ' With rate overrides on, only the rate lines are written and the three hour totals are
           ' not used. Write_Timesheet leaves those totals at zero in that mode.
-          If GarviDex.OverrideMeridianRates Then
-            For i = 0 To RateLines.Count - 1
-              retVal = retVal & StrTable.GetMessageText(4824) & RateLines(i)
-            Next
-          ElseIf AltHours > 0 OrElse StandardHours > 0 OrElse OtherHours > 0 Then
+          If Not GarviDex.OverrideMeridianRates AndAlso (AltHours > 0 OrElse StandardHours > 0 OrElse OtherHours > 0) Then
             ' Totals are written in minutes, and a zero total becomes an empty field. For example,
             ' 7.5 hours is written as 450.
             retVal = retVal & StrTable.GetMessageText(1057280) & JobName & StrTable.GetMessageText(17466) & If(AltHours = 0, "", CStr(AltHours * 60))
             retVal = retVal & StrTable.GetMessageText(17466) & If(StandardHours = 0, "", CStr(StandardHours * 60)) & StrTable.GetMessageText(17466)
             retVal = retVal & If(OtherHours = 0, "", CStr(OtherHours * 60)) & StrTable.GetMessageText(24710)
           End If
+
+          For i = 0 To RateLines.Count - 1
+            retVal = retVal & StrTable.GetMessageText(4824) & RateLines(i)
+          Next
 
           For i = 0 To NoteLines.Count - 1
             retVal = retVal & StrTable.GetMessageText(4824) & NoteLines(i)
@@ -167,25 +167,26 @@ Public Class clDB_Meridian
   Public Function Initialise(ByRef Form As Form, ByVal Mappings As clGlobalSettings.MyobSettings, ByRef inoutPreviousPath As String, ByVal PeriodEndDate As Date) As Boolean Implements PayrollExporter.IAppInfo.Initialise
     ParentForm = Form
 
-    Dim dlgSave As New SaveFileDialog
-    dlgSave.Title = "Save " & App_Title & " Upload File"
+    Using dlgSave As New SaveFileDialog
+      dlgSave.Title = "Save " & App_Title & " Upload File"
 
-    Try
-      ' If building the name from the previous path throws, the file name falls back to the date
-      ' alone.
-      dlgSave.FileName = inoutPreviousPath & If(inoutPreviousPath = "", "", StrTable.GetMessageText(17466)) & "\" & Format(PeriodEndDate, "yyyy-MM-dd")
-    Catch
-      dlgSave.FileName = "\" & Format(PeriodEndDate, "yyyy-MM-dd")
-    End Try
+      Try
+        ' If building the name from the previous path throws, the file name falls back to the date
+        ' alone.
+        dlgSave.FileName = inoutPreviousPath & If(inoutPreviousPath = "", "", StrTable.GetMessageText(17466)) & "\" & Format(PeriodEndDate, "yyyy-MM-dd")
+      Catch
+        dlgSave.FileName = "\" & Format(PeriodEndDate, "yyyy-MM-dd")
+      End Try
 
-    ' Cancelling the dialog returns False and leaves the file path unset.
-    If dlgSave.ShowDialog <> Windows.Forms.DialogResult.OK Then Return False
+      ' Cancelling the dialog returns False and leaves the file path unset.
+      If dlgSave.ShowDialog <> Windows.Forms.DialogResult.OK Then Return False
 
-    ' Hands the chosen folder back through the ByRef argument so the next export opens there.
-    inoutPreviousPath = My.Computer.FileSystem.GetParentPath(dlgSave.FileName)
+      ' Hands the chosen folder back through the ByRef argument so the next export opens there.
+      inoutPreviousPath = My.Computer.FileSystem.GetParentPath(dlgSave.FileName)
 
-    InputXML.FilePath = dlgSave.FileName
-    InputXML.PeriodEndDate = PeriodEndDate
+      InputXML.FilePath = dlgSave.FileName
+      InputXML.PeriodEndDate = PeriodEndDate
+    End Using
 
     Return True
   End Function
