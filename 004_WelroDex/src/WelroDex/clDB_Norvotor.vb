@@ -60,7 +60,7 @@ Public Class clDB_Norvotor
             If String.IsNullOrEmpty(val) Then
                 strResponse = ""
             Else
-                strResponse = "<" & val & "<"
+                strResponse = """" & val & """"
             End If
             Return strResponse
         End Function
@@ -96,7 +96,7 @@ Public Class clDB_Norvotor
                     strResponse = strResponse & FixXML_Val(F.MappedColumn) & ","
                     strResponse = strResponse & FixXML_Val(Format(F.Value, "#0.00")) & ","
                     strResponse &= FixXML_Val(F.CostCenter)
-                    strResponse = strResponse & "..."
+                    strResponse = strResponse & vbCrLf
                     F = Nothing
                 Next
             Next
@@ -135,7 +135,7 @@ Public Class clDB_Norvotor
                     strResponse = strResponse & FixXML_Val("") & ","
                     strResponse = strResponse & FixXML_Val(If(F.PayCodeType.ToUpper = "HOURS", Format(F.Value, "#0.00"), "")) & ","
                     strResponse = strResponse & FixXML_Val(If(F.PayCodeType.ToUpper <> "HOURS", Format(F.Value, "#0.00"), ""))
-                    strResponse = strResponse & "..."
+                    strResponse = strResponse & vbCrLf
                     F = Nothing
                 Next
             Next
@@ -187,12 +187,16 @@ Public Class clDB_Norvotor
         intSiteMapping = Mappings.IndexOfCompanyFile(SiteName)
         If intSiteMapping <> -1 Then
             SaveFileSiteName = Mappings.CompanyFiles(intSiteMapping).CompanyFile
+        Else
+            SaveFileSiteName = SiteName
         End If
         strXML = PayExp.OutPutCSVPrideNex_And_Arrow
         Try
             My.Computer.FileSystem.WriteAllText(Path & "Roster_CloudPayroll_PrideNex_And_Arrow_Comms_" & SaveFileSiteName & "_" & useSubmit.TimeSheetStartDate.ToString("yyyy_MM_dd") & ".txt", strXML, False, System.Text.Encoding.ASCII)
         Catch ex As Exception
+            outError = ex.Message
             MessageDialogs.MessageBoxCompat.ShowMessage(frmRef, "An error has occured:" & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            Return False
         End Try
         Return True
     End Function
@@ -329,7 +333,7 @@ Public Class clDB_Norvotor
         Dim parts As String()
 
         newLantavia = New List(Of String)
-        newLantavia.Add("Timesheet Column")
+        newLantavia.Add("TIMESHEET COLUMN")
         newLantavia.Add("HOURS")
         ItemName = ""
 
@@ -359,7 +363,7 @@ Public Class clDB_Norvotor
                 CombineColumns = True
         End Select
 
-        If ItemName = "Timesheet Column" Then
+        If ItemName = "TIMESHEET COLUMN" Then
             PayExp.AddItem(StaffEnt.ExternalPayrollCode, ItemName, PayrollCategory, Hours, Job1, CombineColumns)
         ElseIf ItemName = "HOURS" Then
             PayExp.AddItem(StaffEnt.ExternalPayrollCode, ItemName, PayrollCategory, Hours, Job1, CombineColumns)
