@@ -78,17 +78,18 @@ Public Class clDB_PAYPAC : Implements PayrollExporter.IAppInfo
             For T = 0 To Departments.Items.Count - 1
                 ' Each pass limits Process to one department, so the file is grouped by department
                 ' in Departments order.
-                Dim sResultAsSplit As String = Process(SiteName, RunningParallel, Mappings, useSubmit, sValidDepts, Departments, SplitByDept, sValidDepts(T), peDateUse, batchUse, outError)
+                Dim sResultAsSplit As String = Process(SiteName, RunningParallel, Mappings, useSubmit, sValidDepts, Departments, SplitByDept, sValidDepts(T), peDateUse, batchUse, strIm)
                 If sResultAsSplit <> "" Then sTemp &= sResultAsSplit
             Next
         Else
             If Departments.Items.Count > 0 Then
                 Call ConvertTSToSplit(useSubmit, Departments, Not _IsWeekly)
             End If
-            sTemp &= Process(SiteName, RunningParallel, Mappings, useSubmit, sValidDepts, Departments, SplitByDept, "", peDateUse, batchUse, outError)
+            sTemp &= Process(SiteName, RunningParallel, Mappings, useSubmit, sValidDepts, Departments, SplitByDept, "", peDateUse, batchUse, strIm)
         End If
 
         If strIm <> "" Then
+            outError &= IIf(outError <> "", vbCrLf, "") & strIm
             MessageDialogs.MessageBoxCompat.ShowMessage(Me._Form, "Errors:" & strIm, MsgBoxStyle.OkOnly, Nothing)
             Return False
         End If
@@ -172,7 +173,9 @@ Public Class clDB_PAYPAC : Implements PayrollExporter.IAppInfo
                             Dim Minutes As Integer = useSubmit.Rows(t).GetSplitColumnMinutes(I, sDeptName) + IIf(dpt = 0, useSubmit.Rows(t).Adjustments(I) * 60, 0)
 
                             ' Zero-minute cells are skipped; negative totals are still written.
-                            If Minutes <> 0 Then
+                            If Minutes <> 0 AndAlso J = -1 Then
+                                outIssues &= IIf(outIssues <> "", vbCrLf, "") & useSubmit.Staff(iStaff).FullName(True, False, True, False) & " - timesheet column '" & colSub.Name & "' has no matching pay group column"
+                            ElseIf Minutes <> 0 Then
                                 Dim rate As Single = 0
                                 'Fixed Rate
                                 Dim PayrollCodeUse As String = useSubmit.PayGroups.Columns(J).PayrollCode
