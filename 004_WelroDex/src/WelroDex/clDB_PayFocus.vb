@@ -186,11 +186,12 @@ Public Class clDB_PayFocus
     Public Function Finish_Current_Store(ByVal SiteName As String, ByVal FullSiteName As String, ByVal RunningParallel As Boolean, ByVal PayrollFormat As modEnums.enmPayrollFormat, ByVal Mappings As clGlobalSettings.MyobSettings, ByVal useSubmit As clSubmitted, ByVal Success As Boolean, ByVal ComparisonOnly As Boolean, ByVal Departments As clDepartments, ByVal Allowances As ObsaTo.Core.APIDictionaryList(Of String, ObsaTo.Core.Allowance), ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Finish_Current_Store
         Try
             ' The name is the site plus the start date moved forward 13 days for fortnightly
-            ' timesheets, otherwise 7 days.
-            Dim FileName As String = FullSiteName & "_" & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 7)), "yyyy-MM-dd") & ".txt"
+            ' timesheets, otherwise 6 days.
+            Dim FileName As String = RemoveInvalidFNChars(FullSiteName) & "_" & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "yyyy-MM-dd") & ".txt"
             ' The file goes into a PayrollExport subfolder of the chosen folder, and an existing
             ' file of the same name is overwritten. ASCII encoding turns any non-ASCII character
             ' in names into '?'. Any failure is returned through outError rather than thrown.
+            My.Computer.FileSystem.CreateDirectory(PFDB.OutputFolder & "\PayrollExport")
             My.Computer.FileSystem.WriteAllText(PFDB.OutputFolder & "\PayrollExport\" & FileName, PFDB.STR, False, System.Text.Encoding.ASCII)
             MessageDialogs.MessageBoxCompat.ShowMessage(ParentForm, "Time sheets written to " & PFDB.OutputFolder & "\PayrollExport\" & FileName, MsgBoxStyle.OkOnly, Nothing)
         Catch ex As Exception
