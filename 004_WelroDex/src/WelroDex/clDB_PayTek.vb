@@ -131,15 +131,16 @@ Public Class clDB_PayTek
                 ' Actually write the roster file out to the export directory
                 Try
 
-                    ' ExportDirectory is joined to the file name with no separator added, so the
-                    ' mapped value must end with a directory separator for the file to land inside
-                    ' that folder. An existing file with the same site and start date is
+                    ' ExportDirectory is joined to the file name with a directory separator, so the
+                    ' file lands inside that folder. An existing file with the same site and start date is
                     ' overwritten, and ASCII encoding turns any non-ASCII character into "?".
-                    My.Computer.FileSystem.WriteAllText(ExportDirectory + "TimeImportPro_CSV_" & FullSiteName & "_" & useSubmit.TimeSheetStartDate.ToString(StringTable.StringTable.GetMessageText(131546)) & ".csv",
+                    My.Computer.FileSystem.WriteAllText(System.IO.Path.Combine(ExportDirectory, "TimeImportPro_CSV_" & FullSiteName & "_" & useSubmit.TimeSheetStartDate.ToString(StringTable.StringTable.GetMessageText(131546)) & ".csv"),
                        _GLData.BuildCsv(), False, System.Text.Encoding.ASCII)
 
                 Catch ex As Exception
                     MessageDialogs.MessageBoxCompat.ShowMessage(_CallingForm, StringTable.StringTable.GetMessageText(162132) & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+                    outError = StringTable.StringTable.GetMessageText(162132) & ex.Message
+                    Return False
                 End Try
 
                 Return True
@@ -274,15 +275,15 @@ Public Class clDB_PayTek
 
         Dim Ind As Integer
 
-        ' Entries are keyed on both the staff code and the external payroll code, so one staff
-        ' member with two different external codes gets two separate entries.
-        Ind = _GLData.FindCategoryIndex(StaffEnt.Code, StaffEnt.ExternalPayrollCode)
-
         ' If EmployeeID is blank, get out!
         If StaffEnt.ExternalPayrollCode.Trim = "" Then
             outError = StringTable.StringTable.GetMessageText(162238) & StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName("", StaffEnt, True, False, False, True, False, False, False, False) & StringTable.StringTable.GetMessageText(130512)
             Return False
         End If
+
+        ' Entries are keyed on both the staff code and the external payroll code, so one staff
+        ' member with two different external codes gets two separate entries.
+        Ind = _GLData.FindCategoryIndex(StaffEnt.Code, StaffEnt.ExternalPayrollCode)
 
         ' Hours are merged per payroll category within the entry. For example, 7.5 and then 2.25
         ' hours under the same category become one line of 9.75.
