@@ -230,6 +230,8 @@ Public Class clDB_Pay_Pack
 
             Catch ex As Exception
                 MessageDialogs.MessageBoxCompat.ShowMessage(ParentForm, "Error saving data: " & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+                outError = "Error saving data: " & ex.Message
+                Return False
             End Try
 
             Success2 = True
@@ -345,7 +347,7 @@ Public Class clDB_Pay_Pack
         ' This covers 14 days from the timesheet start, so Days must hold at least 14 entries.
         ' Unlike WriteLeaveRecord, negative minutes are still written here.
         For Dy = 0 To 13
-            Dim Mins As Double = rowTimePeriod.Days(Dy).GetSplitColumnMinutes(Col) + rowTimePeriod.Adjustments(Col) * 60
+            Dim Mins As Double = rowTimePeriod.Days(Dy).GetSplitColumnMinutes(Col) + If(Dy = 0, rowTimePeriod.Adjustments(Col) * 60, 0)
             Dim Hrs = (Mins) / 60
 
             If Mins = 0 Then Continue For 'Possible that the balance of the leave is pending... so don't automatically exit.
@@ -367,7 +369,7 @@ Public Class clDB_Pay_Pack
         ' line.
         For Dy = 0 To 13
             Dim Mins As Double = 0
-            Mins = rowTimePeriod.Days(Dy).GetSplitColumnMinutes(Col) + rowTimePeriod.Adjustments(Col) * 60
+            Mins = rowTimePeriod.Days(Dy).GetSplitColumnMinutes(Col) + If(Dy = 0, rowTimePeriod.Adjustments(Col) * 60, 0)
             If Mins > 0 Then
                 If Output <> "" Then Output &= StrTable.GetMessageText(4824)
                 Output &= StrTable.GetMessageText(162918) & Format(Mins / 60, StrTable.GetMessageText(134282)) & StrTable.GetMessageText(21468) & TimeSheetStartDate.AddDays(Dy).ToString(StrTable.GetMessageText(131112))
@@ -591,10 +593,10 @@ Public Class clDB_Pay_Pack
             For row0 As Integer = 0 To EmpLines.Count - 1
                 Dim key As String = EmpLines.Keys(row0)
                 ' The output is re-keyed by payroll code, then first name, then surname, taken
-                ' from each staff member's first line. That first line is always the employee line
+                ' from each staff member's first line, then staff code. That first line is always the employee line
                 ' because AddEmployeeRecord creates the list with it. The keys must be unique,
                 ' because SortedDictionary.Add throws ArgumentException on a duplicate key.
-                Dim SortKey As String = EmpLines(key)(0).Cols(3) & "~" & EmpLines(key)(0).Cols(2) & "~" & EmpLines(key)(0).Cols(1)
+                Dim SortKey As String = EmpLines(key)(0).Cols(3) & "~" & EmpLines(key)(0).Cols(2) & "~" & EmpLines(key)(0).Cols(1) & "~" & key
                 Dim empDetails = EmpLines(key)
                 Sorted.EmpLines.Add(SortKey, empDetails)
             Next
