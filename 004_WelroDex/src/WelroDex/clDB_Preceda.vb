@@ -156,7 +156,7 @@ Public Class clDB_Preceda
         Else If PayCodeUse.StartsWith("T-") Then
             Preceda.Employees(CurrentEmp).AddHours(PayCodeUse.Substring(2), ColumnName, Hours, timesheetDate, "T-", Job1)
         Else If PayCodeUse.StartsWith("$") Then
-            Preceda.Employees(CurrentEmp).AddHours(PayCodeUse.Substring(2), ColumnName, Hours, timesheetDate, "$", Job1)
+            Preceda.Employees(CurrentEmp).AddHours(PayCodeUse.Substring(1), ColumnName, Hours, timesheetDate, "$", Job1)
             Return True
         Else If PayCodeUse.StartsWith("X-") Then
             Preceda.Employees(CurrentEmp).AddHours(PayCodeUse.Substring(2), ColumnName, Hours, timesheetDate, "X-", Job1)
@@ -368,8 +368,8 @@ Public Class clDB_Preceda
 
         Public Company_File As String
         Public JobNumber As String
-        Public LeaveRoles As List(Of String) 'Take all leaves not just ARL
-        Public Employees As List(Of EmployeeRecord)
+        Public LeaveRoles As New List(Of String) 'Take all leaves not just ARL
+        Public Employees As New List(Of EmployeeRecord)
         'Note: Only employees to be paid are included in the list
         Public PeriodEndDate As Date
 
