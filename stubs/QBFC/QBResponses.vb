@@ -15,6 +15,7 @@ Namespace Interop.QBFC10
     Public Interface IResponse
         ReadOnly Property StatusCode As Integer
         ReadOnly Property StatusMessage As String
+        ReadOnly Property StatusSeverity As String
         ReadOnly Property Type As IQBENResponseTypeType
         ''' <summary>The returned records: a *RetList of the response's type, or Nothing.</summary>
         ReadOnly Property Detail As Object

@@ -83,10 +83,12 @@ Namespace Interop.QBFC10
         Private ReadOnly _type As New IQBENResponseTypeType
         Private ReadOnly _code As Integer
         Private ReadOnly _message As String
+        Private ReadOnly _severity As String
 
         Friend Sub New(ByVal rs As XElement)
             Integer.TryParse(CStr(rs.Attribute("statusCode")), _code)
             _message = If(CStr(rs.Attribute("statusMessage")), "")
+            _severity = If(CStr(rs.Attribute("statusSeverity")), "")
             Dim kind As ENResponseType
             If [Enum].TryParse("rt" & rs.Name.LocalName, kind) Then _type.SetValue(kind)
         End Sub
@@ -99,6 +101,11 @@ Namespace Interop.QBFC10
         Public ReadOnly Property StatusMessage As String Implements IResponse.StatusMessage
             Get
                 Return _message
+            End Get
+        End Property
+        Public ReadOnly Property StatusSeverity As String Implements IResponse.StatusSeverity
+            Get
+                Return _severity
             End Get
         End Property
         Public ReadOnly Property Type As IQBENResponseTypeType Implements IResponse.Type

@@ -326,8 +326,8 @@ Public Class clDB_Quickbooks
       Dim UpdateStaff As Interop.QBFC10.IEmployeeMod
 
       Try
-         ' In individual mode each call gets its own request set. Otherwise the set lives across
-         ' calls until Start_Next_Store clears it, and each call appends to it before sending.
+         ' In individual mode each call gets its own request set. Otherwise the set is also
+         ' cleared after each send, so each call sends only its own mod.
          If Mappings.CreateXeroEntriesIndividually Then
             CreateEmployeesSet = Nothing
          End If
@@ -361,6 +361,7 @@ Public Class clDB_Quickbooks
          Next
 
          Session.DoRequests(CreateEmployeesSet)
+         CreateEmployeesSet = Nothing
 
       Catch ex As Exception
          outError = eGetClassMethodDesc(ex)
@@ -425,15 +426,15 @@ Public Class clDB_Quickbooks
             tranx.EntityRef.ListID.SetValue(EmpRecID)
             tranx.Notes.SetValue("Timesheet: " & Format(Now, "HH:mm") & " " & My.Application.Info.AssemblyName & " by " & RegisteredLicensee & " at " & RegisteredStore & ".")
             Dim sMinutes, sSeconds As Single
-            ' Hours is split into whole hours, minutes and rounded seconds for the Duration field.
-            ' For example, 7.755 hours gives 465.3 total minutes, less 420, which is 45.3 minutes
-            ' and 18 seconds, so the entry is 7:45:18.
-            sMinutes = Hours * 60
-            sMinutes = sMinutes - Math.Truncate(Hours) * 60
-            sSeconds = (sMinutes - Math.Truncate(sMinutes)) * 60
+            ' Hours is converted to rounded total seconds, then split into hours, minutes and
+            ' seconds for the Duration field. For example, 7.755 hours gives 27918 seconds, so
+            ' the entry is 7:45:18.
+            Dim lTotalSeconds As Long = CLng(Math.Round(CDbl(Hours) * 3600, 0, MidpointRounding.AwayFromZero))
+            sMinutes = (lTotalSeconds Mod 3600) \ 60
+            sSeconds = lTotalSeconds Mod 60
             ' CShort throws on more than 32767 hours. The Catch turns that into a False result
             ' with the message in outError.
-            tranx.Duration.SetValue(CShort(Math.Truncate(Hours)), CShort(Math.Truncate(sMinutes)), CShort(Math.Round(sSeconds, 0, MidpointRounding.AwayFromZero)), False)
+            tranx.Duration.SetValue(CShort(lTotalSeconds \ 3600), CShort(sMinutes), CShort(sSeconds), False)
             tranx.IsBillable.SetValue(False)
             If bAllow AndAlso Job1 <> "" Then
                ' This must use the same PromptCred choice as the lookup above, because customers
@@ -447,7 +448,13 @@ Public Class clDB_Quickbooks
             ' PayrollCategory must match an existing wage item's full name.
             tranx.PayrollItemWageRef.FullName.SetValue(PayrollCategory)
 
-            Session.DoRequests(CreateClockingsTranxSet)
+            tmpResp = Session.DoRequests(CreateClockingsTranxSet)
+            If tmpResp IsNot Nothing AndAlso tmpResp.ResponseList IsNot Nothing AndAlso tmpResp.ResponseList.Count > 0 Then
+               If tmpResp.ResponseList.GetAt(0).StatusSeverity = "Error" Then
+                  outError = "QuickBooks error: " & tmpResp.ResponseList.GetAt(0).StatusMessage
+                  Return False
+               End If
+            End If
          End If
 
       Catch ex As Exception
@@ -682,8 +689,14 @@ Public Class clDB_Quickbooks
          Return False
       Finally
          If Not Session Is Nothing Then
-            Session.EndSession()
-            Session.CloseConnection()
+            Try
+               Session.EndSession()
+            Catch
+            End Try
+            Try
+               Session.CloseConnection()
+            Catch
+            End Try
          End If
       End Try
 
