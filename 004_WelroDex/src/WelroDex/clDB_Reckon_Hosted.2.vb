@@ -197,15 +197,18 @@ Namespace WelroDex
             'Create new entry
             Dim InsertXmlResponse As String = ""
             Dim InsertXmlError As String = ""
-            ' Only the response text is used here. When it is empty, the existing-entry step is
-            ' skipped and the inserts still go ahead.
-            ReckonApiBridge.SendPayrollRequest(_parentForm, PayrollFormat, InsertXml_Complete, InsertXmlResponse, InsertXmlError, ReckonApiBridge.SyncMode.Hosted, Nothing)
+            ' A failed query stops before anything is inserted. When the response is empty, the
+            ' existing-entry step is skipped and the inserts still go ahead.
+            If ReckonApiBridge.SendPayrollRequest(_parentForm, PayrollFormat, InsertXml_Complete, InsertXmlResponse, InsertXmlError, ReckonApiBridge.SyncMode.Hosted, Nothing) = False Then
+                modMessageBox.Show(_parentForm, InsertXmlError, StringTable.StringTable.GetMessageText(165838))
+                Return False
+            End If
 
             ' Some entries may already exist. Read them if they do.
 
             If InsertXmlResponse <> "" Then
                 ' Any exception while reading existing entries, prompting or overwriting them is
-                ' swallowed, and posting continues with the inserts.
+                ' reported, and the export stops before the inserts.
                 Try
                     Dim XmlTimesheets As QBXML = GenericXmlSerializer.DeserializeObject(Of QBXML)(InsertXmlResponse)
 
@@ -286,6 +289,8 @@ Namespace WelroDex
 
                 Catch ex As Exception
                     ' Hmm something went wrong there.
+                    modMessageBox.Show(_parentForm, Err.Description, StringTable.StringTable.GetMessageText(165838))
+                    Return False
                 End Try
             End If
 
