@@ -156,12 +156,12 @@ Partial Public Class clDB_Reckon_Hosted
         getString = "<TimeTrackingQueryRq requestID=""5"">"
         getString &= "     <TxnDateRangeFilter>"
 
-        getString &= "        <FromTxnDate>" & StartDate.ToString & "</FromTxnDate>"
+        getString &= "        <FromTxnDate>" & StartDate.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "</FromTxnDate>"
 
         ' The end date is inclusive. Adding 13 days gives a 14-day fortnight and adding 6 gives a
         ' 7-day week, so a period starting on day 1 ends on day 14 or day 7.
         UseDate = StartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6))
-        getString &= "        <ToTxnDate>" & UseDate.ToString & "</ToTxnDate>"
+        getString &= "        <ToTxnDate>" & UseDate.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "</ToTxnDate>"
         getString &= "      </TxnDateRangeFilter>"
         getString &= "</TimeTrackingQueryRq>"
 
@@ -216,12 +216,17 @@ Partial Public Class clDB_Reckon_Hosted
                         TimeString = TimeString.Replace("M", ",")
                         TimeString = TimeString.Replace("S", "")
 
+                        NumHours = 0
+                        NumMins = 0
+                        Numsecs = 0
                         If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H") Then
                             NumHours = Split(TimeString, ",")(0)
                         End If
-                        NumMins = Split(TimeString, ",")(1)
+                        If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("M") Then
+                            NumMins = Split(TimeString, ",")(If(mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H"), 1, 0))
+                        End If
                         If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("S") Then
-                            Numsecs = Split(TimeString, ",")(2)
+                            Numsecs = Split(TimeString, ",")(UBound(Split(TimeString, ",")))
                         End If
 
                         Dim tempNumHours As Single
@@ -242,10 +247,10 @@ Partial Public Class clDB_Reckon_Hosted
 
             End If
             ' Returns True even when the response holds no time entries. A failure while parsing
-            ' falls through to False without setting outError.
+            ' sets outError and falls through to False.
             Return True
         Catch ex As Exception
-
+            outError = DescribeException(ex)
         End Try
 
         Return False
