@@ -231,7 +231,7 @@ Partial Public Class clDB_Reckon_Hosted
             Dim QB As QBXML = GenericXmlSerializer.DeserializeObject(Of QBXML)(b)
             ' A negative status code is treated as failure and yields an empty list. An empty
             ' response also yields an empty list.
-            If QB.QBXMLMsgsRs.PayrollItemWageQueryRs.StatusCode >= 0 Then
+            If Not QB.QBXMLMsgsRs Is Nothing AndAlso Not QB.QBXMLMsgsRs.PayrollItemWageQueryRs Is Nothing AndAlso QB.QBXMLMsgsRs.PayrollItemWageQueryRs.StatusCode >= 0 Then
                 If Not QB.QBXMLMsgsRs.PayrollItemWageQueryRs.PayrollItemWageRet Is Nothing Then
                     For x = 0 To QB.QBXMLMsgsRs.PayrollItemWageQueryRs.PayrollItemWageRet.Count - 1
                         With QB.QBXMLMsgsRs.PayrollItemWageQueryRs.PayrollItemWageRet(x)
