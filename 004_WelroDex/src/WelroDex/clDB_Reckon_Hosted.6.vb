@@ -45,7 +45,7 @@ Partial Public Class clDB_Reckon_Hosted
     ''' so later export steps can report through it.
     ''' </summary>
     Public Function UpdateProgressInternally(ByRef ChangeProgress As PayrollExporter.delChangeProgress, ByVal FullSiteName As String) As Boolean Implements PayrollExporter.IAppInfo.UpdateProgressInternally
-        Me._lastErrorMessage = FullSiteName : Me._progressCallback = ChangeProgress
+        Me._progressCallback = ChangeProgress
         Return True ' can update internally
     End Function
 
