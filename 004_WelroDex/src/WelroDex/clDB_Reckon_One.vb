@@ -216,6 +216,10 @@ Public Class clDB_Reckon_One
                             Return False
                     End Select
                 End If
+            ElseIf outError <> "" Then
+                ' GetPayRuns also returns False, with no message, when no pay run matches the
+                ' period; only a failed request stops here.
+                Return False
             End If
             Dim PayRunId As String = ""
             ' The run ID is read inside a Try, so it stays empty if the property read throws.
@@ -421,7 +425,7 @@ Public Class clDB_Reckon_One
         mLeaveCats = New List(Of modXero.clsPayCat)
         ' No form is passed, so any message box raised by the book lookup has no owner.
         If Not GetCompanyFileForMapping(Nothing, Mappings, SiteName, mBookID) Then Return False
-        outError = modReckon_One.SetCompanyInfo(mForm, _comodMain.GetMyMYOBEmailForPayrollSystem(Mappings), _comodMain.GetMyMYOBPasswordForPayrollSystem(Mappings), mCompanyCode, Mappings.UseManualXeroAuth)
+        outError = modReckon_One.SetCompanyInfo(mForm, _comodMain.GetMyMYOBEmailForPayrollSystem(Mappings), _comodMain.GetMyMYOBPasswordForPayrollSystem(Mappings), mBookID, Mappings.UseManualXeroAuth)
         If outError <> "" Then Return False
         ' Employees and all three category lists must be loaded before any timesheet line is
         ' mapped. The first failure returns False with outError set.
@@ -471,6 +475,7 @@ Public Class clDB_Reckon_One
             If mEmployees.Item(i).EmployeeInfo IsNot Nothing Then
                 If mEmployees.Item(i).EmployeeInfo.EmployeeData.PaySetup IsNot Nothing AndAlso mEmployees.Item(i).EmployeeInfo.EmployeeData.PaySetup.Earnings IsNot Nothing Then
                     For j As Integer = 0 To mEmployees.Item(i).EmployeeInfo.EmployeeData.PaySetup.Earnings.Count - 1
+                        PayCategoryName = ""
                         For k As Integer = 0 To mPayCats.Count - 1
                             If mPayCats.Item(k).ID = mEmployees.Item(i).EmployeeInfo.EmployeeData.PaySetup.Earnings.Item(j).PayItemsEarningsId Then
                                 PayCategoryName = mPayCats.Item(k).Name
@@ -567,45 +572,48 @@ Public Class clDB_Reckon_One
                                                    Password As String, SiteName As String, ByRef outPayCats As List(Of modXero.clsPayCat), ByRef outTrackCats As List(Of modXero.clsPayCat)) As Boolean Implements PayrollExporter.IAppInfo.RefreshTimesheetColumnCodeList
         Form.Enabled = False
         Form.UseWaitCursor = True
-        outPayCats = New List(Of modXero.clsPayCat)
-        Dim out As String = "", BookID As String = ""
-        If Not GetCompanyFileForMapping(Form, Mappings, SiteName, BookID) Then
-            Return False
-        End If
-        mEmail = _comodMain.GetMyMYOBEmailForPayrollSystem(Mappings)
-        mPassword = _comodMain.GetMyMYOBPasswordForPayrollSystem(Mappings)
-        mBookID = BookID
-        out = modReckon_One.SetCompanyInfo(Form, mEmail, mPassword, mBookID, Mappings.UseManualXeroAuth)
-        If out <> "" Then
-            Return False
-        End If
-        Dim PayCats As New List(Of modXero.clsPayCat)
-        If Not modReckon_One.GetPayCats(Form, PayCats, out) Then
-            MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
-            Return False
-        End If
-        Dim PayCatsSuper As New List(Of modXero.clsPayCat)
-        If Not modReckon_One.GetPayCatsWithSuper(Form, PayCatsSuper, out) Then
-            MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
-            Return False
-        End If
-        Dim LeaveCats As New List(Of modXero.clsPayCat)
-        If Not modReckon_One.GetLeaveCats(Form, LeaveCats, out) Then
-            MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
-            Return False
-        End If
-        ' The order of the three AddRange calls matches the order AddMap searches, though the sort
-        ' that follows reorders the list by name.
-        outPayCats.AddRange(PayCats)
-        outPayCats.AddRange(PayCatsSuper)
-        outPayCats.AddRange(LeaveCats)
+        Try
+            outPayCats = New List(Of modXero.clsPayCat)
+            Dim out As String = "", BookID As String = ""
+            If Not GetCompanyFileForMapping(Form, Mappings, SiteName, BookID) Then
+                Return False
+            End If
+            mEmail = _comodMain.GetMyMYOBEmailForPayrollSystem(Mappings)
+            mPassword = _comodMain.GetMyMYOBPasswordForPayrollSystem(Mappings)
+            mBookID = BookID
+            out = modReckon_One.SetCompanyInfo(Form, mEmail, mPassword, mBookID, Mappings.UseManualXeroAuth)
+            If out <> "" Then
+                Return False
+            End If
+            Dim PayCats As New List(Of modXero.clsPayCat)
+            If Not modReckon_One.GetPayCats(Form, PayCats, out) Then
+                MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
+                Return False
+            End If
+            Dim PayCatsSuper As New List(Of modXero.clsPayCat)
+            If Not modReckon_One.GetPayCatsWithSuper(Form, PayCatsSuper, out) Then
+                MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
+                Return False
+            End If
+            Dim LeaveCats As New List(Of modXero.clsPayCat)
+            If Not modReckon_One.GetLeaveCats(Form, LeaveCats, out) Then
+                MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
+                Return False
+            End If
+            ' The order of the three AddRange calls matches the order AddMap searches, though the sort
+            ' that follows reorders the list by name.
+            outPayCats.AddRange(PayCats)
+            outPayCats.AddRange(PayCatsSuper)
+            outPayCats.AddRange(LeaveCats)
 
-        ' All three sources are merged and sorted by name, giving one combined list for mapping.
-        outPayCats.Sort(Function(a As modXero.clsPayCat, b As modXero.clsPayCat) a.Name.CompareTo(b.Name))
+            ' All three sources are merged and sorted by name, giving one combined list for mapping.
+            outPayCats.Sort(Function(a As modXero.clsPayCat, b As modXero.clsPayCat) a.Name.CompareTo(b.Name))
 
-        ' The form is re-enabled only here, on the success path.
-        Form.UseWaitCursor = False
-        Form.Enabled = True
+        Finally
+            ' The form is re-enabled here, on every path out.
+            Form.UseWaitCursor = False
+            Form.Enabled = True
+        End Try
         Return True
     End Function
 
@@ -711,29 +719,32 @@ Public Class clDB_Reckon_One
     Public Function RefreshAccrualsList(Form As Form, PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, SiteName As String, ByRef outAccruals As List(Of modXero.clsPayCat)) As Boolean Implements PayrollExporter.IAppInfo.RefreshAccrualsList
         Form.Enabled = False
         Form.UseWaitCursor = True
-        Dim out As String = "", BookID As String = ""
-        If Not GetCompanyFileForMapping(Form, Mappings, SiteName, BookID) Then
-            Return False
-        End If
-        mEmail = _comodMain.GetMyMYOBEmailForPayrollSystem(Mappings)
-        mPassword = _comodMain.GetMyMYOBPasswordForPayrollSystem(Mappings)
-        mBookID = BookID
-        out = modReckon_One.SetCompanyInfo(Form, mEmail, mPassword, mBookID, Mappings.UseManualXeroAuth)
-        If out <> "" Then
-            Return False
-        End If
-        Dim LeaveCats As New List(Of modXero.clsPayCat)
-        If Not modReckon_One.GetLeaveCats(Form, LeaveCats, out) Then
-            MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
-            Return False
-        End If
-        ' outAccruals is not created here, so the caller must pass a list that already exists.
-        outAccruals.AddRange(LeaveCats)
+        Try
+            Dim out As String = "", BookID As String = ""
+            If Not GetCompanyFileForMapping(Form, Mappings, SiteName, BookID) Then
+                Return False
+            End If
+            mEmail = _comodMain.GetMyMYOBEmailForPayrollSystem(Mappings)
+            mPassword = _comodMain.GetMyMYOBPasswordForPayrollSystem(Mappings)
+            mBookID = BookID
+            out = modReckon_One.SetCompanyInfo(Form, mEmail, mPassword, mBookID, Mappings.UseManualXeroAuth)
+            If out <> "" Then
+                Return False
+            End If
+            Dim LeaveCats As New List(Of modXero.clsPayCat)
+            If Not modReckon_One.GetLeaveCats(Form, LeaveCats, out) Then
+                MessageBox.modMessageBox.Show(Form, out, My.Application.Info.AssemblyName)
+                Return False
+            End If
+            ' outAccruals is not created here, so the caller must pass a list that already exists.
+            outAccruals.AddRange(LeaveCats)
 
-        outAccruals.Sort(Function(a As modXero.clsPayCat, b As modXero.clsPayCat) a.Name.CompareTo(b.Name))
+            outAccruals.Sort(Function(a As modXero.clsPayCat, b As modXero.clsPayCat) a.Name.CompareTo(b.Name))
 
-        Form.UseWaitCursor = False
-        Form.Enabled = True
+        Finally
+            Form.UseWaitCursor = False
+            Form.Enabled = True
+        End Try
         Return True
     End Function
 
