@@ -118,6 +118,7 @@ Public Class clDB_SMARTLY
                 Dim ItemCode As String
                 Dim ItemType As String
                 Dim LineType As String
+                Dim RowStart As Integer
 
                 Output = ""
 
@@ -128,6 +129,7 @@ Public Class clDB_SMARTLY
                     For ct = 0 To tCt
                         ' Rows within one staff member are joined by CRLF, with no leading line
                         ' break.
+                        RowStart = Output.Length
                         If Output <> "" Then
                             Output = Output & vbCrLf
                         End If
@@ -192,6 +194,8 @@ Public Class clDB_SMARTLY
                                     ' These rows start with the mapped LineType and carry no item
                                     ' code.
                                     Output = Output & LineType & StringTable.StringTable.GetMessageText(21468) & PayrollCode & StringTable.StringTable.GetMessageText(21468) & StringTable.StringTable.GetMessageText(21468) & CStr(Lines(ct).Hours) & StringTable.StringTable.GetMessageText(21468) & StringTable.StringTable.GetMessageText(21468) & StringTable.StringTable.GetMessageText(21468) & StringTable.StringTable.GetMessageText(21468) & Lines(ct).FirstDate.ToString(StringTable.StringTable.GetMessageText(131112)) & StringTable.StringTable.GetMessageText(21468) & Lines(ct).LastDate.ToString(StringTable.StringTable.GetMessageText(131112))
+                                Else
+                                    Output = Output.Substring(0, RowStart)
                                 End If
                         End Select
                     Next
