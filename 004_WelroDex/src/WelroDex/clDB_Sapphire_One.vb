@@ -165,14 +165,19 @@ Namespace WelroDex
                 My.Computer.FileSystem.WriteAllText(ExportDir + "\" + FullSiteName + "_For_" + useSubmit.TimeSheetStartDate.ToString("yyyyMMdd") + ".xml", CurrentTimesheets.BuildOutputText(), False, System.Text.Encoding.ASCII)
             Catch exc As Exception
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me.tForm, "Couldn't write data - " + exc.Message, MsgBoxStyle.OkOnly, Nothing)
+                outError = "Couldn't write data - " + exc.Message
+                Return False
+            Finally
+                CurrentTimesheets.Groups.Clear()
             End Try
             Return True
         End Function
         Public Function Initialise(ByRef Form As System.Windows.Forms.Form, ByVal Mappings As clGlobalSettings.MyobSettings, ByRef inoutPreviousPath As String, ByVal PeriodEndDate As Date) As Boolean Implements PayrollExporter.IAppInfo.Initialise
             ' The form is kept only as the owner of error dialogs raised during the write.
             tForm = Form
-            ' Only the period end date is set here. BuildOutputText passes it to each group's
-            ' summary.
+            ' A new buffer is created and only the period end date is set here. BuildOutputText
+            ' passes it to each group's summary.
+            CurrentTimesheets = New SiteBuffer()
             CurrentTimesheets.PeriodEndDate = PeriodEndDate
             Return True
         End Function
