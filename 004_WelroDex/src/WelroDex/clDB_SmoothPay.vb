@@ -253,9 +253,9 @@ Public Class clDB_SmoothPay
         Dim sWrite As String
 
         ' The file name is the cleaned site name, two spaces, the end date and ".csv". Weekly adds
-        ' 7 days to the start and fortnightly adds 13, so a start on the 1st gives the 8th or the
+        ' 6 days to the start and fortnightly adds 13, so a start on the 1st gives the 7th or the
         ' 14th.
-        sWrite = o.OutputPath & "\" & RemoveInvalidFileNameChars(FullSiteName) & "  " & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 7)), "yyyy-MM-dd") & ".csv"
+        sWrite = o.OutputPath & "\" & RemoveInvalidFileNameChars(FullSiteName) & "  " & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "yyyy-MM-dd") & ".csv"
 
         Try
             ' Append is False, so an existing file of the same name is overwritten. ASCII encoding
