@@ -46,7 +46,7 @@ Public Class clDB_Sybiz
     Public Function Finish_Current_Store(SiteName As String, FullSiteName As String, RunningParallel As Boolean, PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, useSubmit As clSubmitted, Success As Boolean, ComparisonOnly As Boolean, Departments As clDepartments, Allowances As ObsaTo.Core.APIDictionaryList(Of String, ObsaTo.Core.Allowance), ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Finish_Current_Store
         ' One file per site, named from the site name with invalid file-name characters removed
         ' and the period end as yyyy-MM-dd.
-        Dim strSybizFilePath As String = CurrentStoreInfo._basePath & "Temp_SybizTimesheetExport-" & RemoveInvalidFileNameChars(FullSiteName) & " - " & Format(CurrentStoreInfo._erpPeriodEndTime, "yyyy-MM-dd") & ".CSV"
+        Dim strSybizFilePath As String = System.IO.Path.Combine(CurrentStoreInfo._basePath, "Temp_SybizTimesheetExport-" & RemoveInvalidFileNameChars(FullSiteName) & " - " & Format(CurrentStoreInfo._erpPeriodEndTime, "yyyy-MM-dd") & ".CSV")
         Dim strHead As String = ""
         Dim strLine As String = ""
         Try
@@ -130,6 +130,9 @@ Public Class clDB_Sybiz
             ' The name is stored only when a new entry is created, so the first name seen for a
             ' staff and payroll code pair is the one kept.
             StaffName = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName("", StaffEnt, False, False, False, True, False, False, False, False)
+        Else
+            outError = "No staff member was supplied for this timesheet, so it cannot be exported to Sybiz."
+            Return False
         End If
         ' The entry is created before the payroll-code check, so a staff member with a blank code
         ' still gets an entry. That entry never receives hours, so its export line is empty and
