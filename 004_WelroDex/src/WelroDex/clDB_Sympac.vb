@@ -167,6 +167,13 @@ Public Class clDB_Sympac
                                 ' Tracks per column whether the positive adjustment has been
                                 ' added, so it goes into only one day.
                                 Dim MaxOut(0 To useSubmit.Columns.Count - 1) As Boolean
+                                ' What is still to be taken off for each column's negative
+                                ' adjustment. It is a copy, so the submitted timesheet keeps its
+                                ' adjustments.
+                                Dim AdjustLeft(0 To useSubmit.Columns.Count - 1) As Single
+                                For ColInd = 0 To useSubmit.Columns.Count - 1
+                                    AdjustLeft(ColInd) = useSubmit.Rows(Submitted).Adjustments(ColInd)
+                                Next
 
                                 For Days = 0 To useSubmit.Rows(Submitted).Days.Count - 1
                                     ' Days without paid splits write nothing. A positive
@@ -184,7 +191,7 @@ Public Class clDB_Sympac
                                                 ' Despite the name, this holds hours: 450 minutes
                                                 ' gives 7.5.
                                                 Dim Mins As Single = useSubmit.Rows(Submitted).Days(Days).GetSplitColumnMinutes(ColInd, "") / 60
-                                                Dim AdjustHrs As Single = useSubmit.Rows(Submitted).Adjustments(ColInd)
+                                                Dim AdjustHrs As Single = AdjustLeft(ColInd)
                                                 If AdjustHrs >= 0 Then
                                                     Mins += If(MaxOut(ColInd), 0, AdjustHrs)
                                                     MaxOut(ColInd) = True
@@ -193,10 +200,11 @@ Public Class clDB_Sympac
                                                     ' is clamped to zero instead of writing negative
                                                     ' hours.
                                                     If Mins + AdjustHrs < 0 Then
+                                                        AdjustLeft(ColInd) += Mins
                                                         Mins = 0
-                                                        useSubmit.Rows(Submitted).Adjustments(ColInd) += Mins
                                                     Else
                                                         Mins += AdjustHrs
+                                                        AdjustLeft(ColInd) = 0
                                                     End If
                                                 End If
 
