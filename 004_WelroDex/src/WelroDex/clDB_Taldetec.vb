@@ -353,6 +353,9 @@ Public Class clDB_Taldetec
         Dim FullName As String = ""
         If Not StaffEnt Is Nothing Then
             FullName = modAPIStaffListItem.FullName("", StaffEnt, False, False, False, True, False, False, False, False)
+        Else
+            outError = "No staff entry given for a timesheet row."
+            Return False
         End If
         ' ReallocatedFrom is passed as the Job, so when cross-charging, hours are split by the
         ' store they were reallocated from.
