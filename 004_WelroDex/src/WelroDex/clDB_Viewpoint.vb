@@ -313,7 +313,7 @@ Namespace WelroDex
                                                                                     ' A number-input allowance row puts the entered
                                                                                     ' value where the hours go in a normal row, and
                                                                                     ' gives ten fields in total.
-                                                                                    extra_dataStart &= strEmpRecID & "," & strTSDate & "," & strStartTime & "," & strEndTime & "," & recSplit.optAllow(intOptAllow).Val & "," & strJob1 & "," & strJob2 & "," & strColumnName & "," & categID & "," & descr
+                                                                                    extra_dataStart &= strEmpRecID & "," & strTSDate & "," & strStartTime & "," & strEndTime & "," & recSplit.optAllow(intOptAllow).Val & "," & strJob1 & "," & strJob2 & "," & strColumnName & "," & categID & "," & descr & vbCrLf
                                                                                 ElseIf useSubmit.OptAllow(AllowsId).Ptype = clOptAllowance.AllowancePromptType.Radio_Button Then
 
                                                                                     'radio button - therefore the value can be the name of the radio button S or E
@@ -321,7 +321,7 @@ Namespace WelroDex
                                                                                     ' A radio-button allowance row has no value field,
                                                                                     ' so it holds nine fields. The description is the
                                                                                     ' first character of the chosen value, upper-cased.
-                                                                                    extra_dataStart &= strEmpRecID & "," & strTSDate & "," & strStartTime & "," & strEndTime & "," & strJob1 & "," & strJob2 & "," & strColumnName & "," & categID & "," & descr
+                                                                                    extra_dataStart &= strEmpRecID & "," & strTSDate & "," & strStartTime & "," & strEndTime & "," & strJob1 & "," & strJob2 & "," & strColumnName & "," & categID & "," & descr & vbCrLf
                                                                                 End If
                                                                             End If
                                                                             ' Only the first definition with a matching API_ID
@@ -335,13 +335,12 @@ Namespace WelroDex
                                                             End If
 
                                                         End If
-                                                        If extra_dataStart <> "" Then extra_dataStart &= vbCrLf
 
                                                         ' Main row fields in order: record ID, date, start,
                                                         ' end, hours, job 1, job 2, column name. The row
                                                         ' ends with a trailing comma. Dates use the current
                                                         ' culture's month abbreviations.
-                                                        extra_dataStart &= strEmpRecID & "," & strTSDate & "," & strStartTime & "," & strEndTime & "," & fltHours & "," & strJob1 & "," & strJob2 & "," & strColumnName & "," & vbCrLf
+                                                        extra_dataStart &= strEmpRecID & "," & strTSDate & "," & strStartTime & "," & strEndTime & "," & fltHours.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & strJob1 & "," & strJob2 & "," & strColumnName & "," & vbCrLf
 
 
                                                     End If
