@@ -57,7 +57,7 @@ Public Class clDB_WageEasy
 
         ' Header lines come before all staff records, and the closing TimeSheetData tag is
         ' appended after the last one.
-        Dim FileString As String = "-1" & vbCrLf & "*WageEasy*1.0" & vbCrLf
+        Dim FileString As String = "-1" & vbCrLf & "*WageEasy*1.0" & vbCrLf & "<TimeSheetData>"
         For iRow As Integer = 0 To useSubmit.Rows.Count - 1
             Dim nthRowString As String = ""
             Dim nthRowMinutes As Integer = 0
@@ -137,7 +137,7 @@ Public Class clDB_WageEasy
                                     EventList.Add(StartSplitDate, EndSplitDate, SplitUse.RoleType, SplitUse.Span.Minutes)
                                 Else
                                     nthShiftString &= vbCrLf & vbTab
-                                    nthShiftString &= "<Event>" & Format(StartSplitDate, "yyyy-MM-dd")
+                                    nthShiftString &= "<Event><StartTime>" & Format(StartSplitDate, "yyyy-MM-dd")
                                     nthShiftString &= " " & Format(SplitUse.Span.StartTime.ToDate(dDate, False), "HH:mm:ss")
                                     nthShiftString &= "</StartTime><EndTime>"
                                     nthShiftString &= Format(EndSplitDate, "yyyy-MM-dd")
