@@ -759,9 +759,9 @@ Public Class clDB_Xero_Api
                                     For Count As Integer = 0 To Me.mvarLines.Count - 1
                                         Dim FoundLeaves2 As New List(Of String)
                                         For Count2 As Integer = 0 To Me.mvarLines(Count).Map.Count - 1
-                                            If FoundLeaves.ContainsKey(Me.mvarLines(Count).Map(Count2).TrackingID) = True Then
-                                                If FoundLeaves2.Contains(FoundLeaves(Me.mvarLines(Count).Map(Count2).TrackingID)) = False Then
-                                                    FoundLeaves2.Add(FoundLeaves(Me.mvarLines(Count).Map(Count2).TrackingID))
+                                            If FoundLeaves.ContainsKey(Me.mvarLines(Count).Map(Count2).EarnRate.Split(vbTab)(1)) = True Then
+                                                If FoundLeaves2.Contains(FoundLeaves(Me.mvarLines(Count).Map(Count2).EarnRate.Split(vbTab)(1))) = False Then
+                                                    FoundLeaves2.Add(FoundLeaves(Me.mvarLines(Count).Map(Count2).EarnRate.Split(vbTab)(1)))
                                                 End If
                                             End If
                                         Next
@@ -932,7 +932,7 @@ Skipout:
         ResolveError = ""
         AdvancedSettings = Nothing
         If DialogLauncher.PayrollDatabaseFactory.TryResolveMyobCompany(Form, Mappings, SiteName, LoginFilePath, ResolveError, False, False, AdvancedSettings) = False Then
-            Return False
+            GoTo Fault
         End If
 
         XeroJSON.modXero.SetLoginDetails(Form, PayrollFormat, SiteName, UserID, Password, Mappings.UseManualXeroAuth, Mappings.UseFullManualXeroAuth, LoginFilePath)
@@ -969,6 +969,8 @@ skipout:
         Return True
 
 Fault:
+        Form.UseWaitCursor = False
+        Form.Enabled = True
         If errMess <> "" Then
             MessageBox.modMessageBox.Show(Form, errMess)
         End If
