@@ -13,8 +13,8 @@ Public Class clDB_e_Pay_Day_CSV
 
     Private Class ExportState
         Public CompanyFile As String
-        Public LeaveGroupNames As List(Of String)
-        Public Timesheets As List(Of ExportEmployee)
+        Public LeaveGroupNames As New List(Of String)
+        Public Timesheets As New List(Of ExportEmployee)
         Public PeriodEndDate As Date
         Public PayDate As Date
         Public OutputFile As String
@@ -249,7 +249,7 @@ Public Class clDB_e_Pay_Day_CSV
                     Dim Strn As String = ""
                     For Count As Integer = 0 To AmountsByCode(Code).Values.Count - 1
                         Strn &= Math.Round(CDbl(AmountsByCode(Code).Values(Count)), 2, MidpointRounding.ToEven).ToString("0.00")
-                        If Count < AmountsByCode(Code).Values.Count Then
+                        If Count < AmountsByCode(Code).Values.Count - 1 Then
                             Strn &= ","
                         End If
                     Next
@@ -292,10 +292,10 @@ Public Class clDB_e_Pay_Day_CSV
                         ' Allowance totals and entries with no job are left out of the centre
                         ' list.
                         If Centre <> TotalsKey AndAlso Centre <> "" Then
-                            Strn &= Centre
-                            If Count < HoursByCentreAndCode.Count - 1 Then
+                            If Strn <> "" Then
                                 Strn &= ","
                             End If
+                            Strn &= Centre
                         End If
                     Next
                     Return Strn
@@ -367,8 +367,13 @@ Public Class clDB_e_Pay_Day_CSV
                 ' Overwrites any existing Transactions.csv rather than appending. ASCII encoding
                 ' turns characters outside ASCII, such as accented names or codes, into "?".
                 My.Computer.FileSystem.WriteAllText(TransDestination & "\Transactions.csv", DataJob.BuildCsv(Mappings), False, System.Text.Encoding.ASCII)
+                If _comodFiles.GarviDex.CentralisedPayrollBureau Then
+                    DataJob.Timesheets.Clear()
+                End If
             Catch ex As Exception
                 MessageDialogs.MessageBoxCompat.ShowMessage(_Form, "Error: " & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+                outError = "Pay Day CSV: " & ex.Message
+                Return False
             End Try
             Return True
         End If
