@@ -204,6 +204,10 @@ Partial Public Class clDalsaLio
         ProcessContractor &= IIf(RoleMinutes3 = 0, "", Math.Round(RoleMinutes3 / 60, 2)) & GetLocalizedText(21468)
         ProcessContractor &= IIf(RoleMinutes4 = 0, "", Math.Round(RoleMinutes4 / 60, 2)) & GetLocalizedText(21468)
         ProcessContractor &= IIf(RoleMinutes5 = 0, "", Math.Round(RoleMinutes5 / 60, 2)) & GetLocalizedText(21468)
+        ProcessContractor &= IIf(RoleMinutes6 = 0, "", Math.Round(RoleMinutes6 / 60, 2)) & GetLocalizedText(21468)
+        ProcessContractor &= IIf(RoleMinutes7 = 0, "", Math.Round(RoleMinutes7 / 60, 2)) & GetLocalizedText(21468)
+        ProcessContractor &= IIf(RoleMinutes8 = 0, "", Math.Round(RoleMinutes8 / 60, 2)) & GetLocalizedText(21468)
+        ProcessContractor &= IIf(RoleMinutes9 = 0, "", Math.Round(RoleMinutes9 / 60, 2)) & GetLocalizedText(21468)
         ' The last field has no trailing separator, so the line ends without an empty field.
         ProcessContractor &= IIf(RoleMinutes10 = 0, "", Math.Round(RoleMinutes10 / 60, 2))
 
