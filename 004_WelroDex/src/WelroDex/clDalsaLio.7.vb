@@ -52,6 +52,10 @@ Namespace WelroDex
                 Timesheet &= IIf(Role3 = 0, "", Math.Round(Role3 / 60, 2)) & StringTable.StringTable.GetMessageText(21468)
                 Timesheet &= IIf(Role4 = 0, "", Math.Round(Role4 / 60, 2)) & StringTable.StringTable.GetMessageText(21468)
                 Timesheet &= IIf(Role5 = 0, "", Math.Round(Role5 / 60, 2)) & StringTable.StringTable.GetMessageText(21468)
+                Timesheet &= IIf(Role6 = 0, "", Math.Round(Role6 / 60, 2)) & StringTable.StringTable.GetMessageText(21468)
+                Timesheet &= IIf(Role7 = 0, "", Math.Round(Role7 / 60, 2)) & StringTable.StringTable.GetMessageText(21468)
+                Timesheet &= IIf(Role8 = 0, "", Math.Round(Role8 / 60, 2)) & StringTable.StringTable.GetMessageText(21468)
+                Timesheet &= IIf(Role9 = 0, "", Math.Round(Role9 / 60, 2)) & StringTable.StringTable.GetMessageText(21468)
                 ' The last field has no trailing separator.
                 Timesheet &= IIf(Role10 = 0, "", Math.Round(Role10 / 60, 2))
             End If
