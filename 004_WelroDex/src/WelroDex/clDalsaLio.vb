@@ -73,14 +73,14 @@ Partial Public Class clDalsaLio
 
         Dim csvFile As String = ""
 
-        ' One timestamp is taken so the creation time and both later stamps always match.
+        ' One timestamp is taken so the creation time and the effective date stamp always match.
         Dim mCreationTime As Date = Now()
 
         ' Each field's closing quote is added by the next statement, so these three lines must
         ' stay together and in this order.
         csvFile = """Creation Time:""" & ",""" & Format(mCreationTime, "dd/MM/yyyy h:mm tt")
         'Master File Format :: Month Ending Date:,Effective Date:
-        csvFile += """" & ",""" & Format(EndDate, "dd/MM/yyyy h:mm tt") & """" & ",""" & Format(mCreationTime, "dd/MM/yyyy h:mm tt")
+        csvFile += """" & ",""" & Format(EndDate, "dd/MM/yyyy h:mm tt")
         csvFile += """" & ",""" & Format(mCreationTime, "dd/MM/yyyy h:mm tt") & """"
 
         For i As Integer = 0 To (ForTimesheets.Count - 1)
