@@ -297,7 +297,7 @@ NextSplit:
             Dim shifts As New AwardUtilsv2_0.modAPIAwardDailyShiftv2_0.DailyShiftList(BusinessPeriod, SiteGarviDex.SplitBrkDifferential, StartDate, payUse, useRow, useSplits, Not Departments.Use, Not SiteGarviDex.FortnightlyTimesheet, _comodMain.GetRolesToExcludeFromExceptions(useGroup, payUse))
 
             'Now run through each day for this employee and add a line for each split.
-            For DayAt = 0 To If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)
+            For DayAt = 0 To If(SiteGarviDex.FortnightlyTimesheet, 13, 6)
                 StartDate.AddDays(DayAt)
                 ' Days without a shift produce no lines.
                 If useRow.Days(DayAt).Shift Is Nothing Then Continue For
@@ -313,7 +313,7 @@ NextSplit:
                     If Departments.Use Then
                         ' An unknown department leaves the job code blank instead of failing.
                         If Departments.Items.ContainsKey(useSplit.Department) Then
-                            JobCode = Departments.Items(useSplit.Department).MYOBJob
+                            JobCode = If(RunningParallel, Departments.Items(useSplit.Department).ParallelJobCode, Departments.Items(useSplit.Department).MYOBJob)
                         End If
                     End If
 
