@@ -700,7 +700,7 @@ Public Class clExportAttache
             result = StringTable.StringTable.GetMessageText(135808) & locationCode & StringTable.StringTable.GetMessageText(21468) & empCode & StringTable.StringTable.GetMessageText(134476) & IIf(useRate, StringTable.StringTable.GetMessageText(135802), StringTable.StringTable.GetMessageText(12132)) & StringTable.StringTable.GetMessageText(21468) & payCode & StringTable.StringTable.GetMessageText(21468) & Math.Round(totalMins / 60, 2, MidpointRounding.AwayFromZero) & StringTable.StringTable.GetMessageText(134360) & rate & StringTable.StringTable.GetMessageText(21468) & fromDate & StringTable.StringTable.GetMessageText(21468) & toDate & StringTable.StringTable.GetMessageText(136392)
         Else
             'days are not consecutive so write one line per day
-            For d As Integer = 0 To 13
+            For d As Integer = 0 To dayCount
                 ' Hours are rounded to 2 places away from zero, so 100 minutes give 1.67.
                 Dim dayMins As Integer = CInt(row.Days(d).GetSplitColumnMinutes(colIndex, ""))
                 If dayMins > 0 Then
