@@ -78,8 +78,8 @@ Public Class clExportEmploymentInnovations
                                 ' split.
                                 department = useSubmit.Rows(Index).Days(Day).PaidSplits(0).Department
 
-                                StartTime = System.DateTime.ParseExact(DayStart.Date.ToString("dd/MM/yyyy") & " " & Convert.ToDateTime(useSubmit.Rows(Index).Days(Day).PaidSplits(0).Span.StartTime.ToString(False, False)).ToString("yyyy-MM-dd"), "H:mm", CultureInfo.InvariantCulture)
-                                EndTime = System.DateTime.ParseExact(DayStart.Date.ToString("dd/MM/yyyy") & " " & Convert.ToDateTime(useSubmit.Rows(Index).Days(Day).PaidSplits(useSubmit.Rows(Index).Days(Day).PaidSplits.Count - 1).Span.EndTime.ToString(False, False)).ToString("yyyy-MM-dd"), "H:mm", CultureInfo.InvariantCulture)
+                                StartTime = System.DateTime.ParseExact(DayStart.Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(useSubmit.Rows(Index).Days(Day).PaidSplits(0).Span.StartTime.ToString(False, False)).ToString("H:mm", CultureInfo.InvariantCulture), "dd/MM/yyyy H:mm", CultureInfo.InvariantCulture)
+                                EndTime = System.DateTime.ParseExact(DayStart.Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(useSubmit.Rows(Index).Days(Day).PaidSplits(useSubmit.Rows(Index).Days(Day).PaidSplits.Count - 1).Span.EndTime.ToString(False, False)).ToString("H:mm", CultureInfo.InvariantCulture), "dd/MM/yyyy H:mm", CultureInfo.InvariantCulture)
 
                                 For DBIndex = 0 To useSubmit.Columns.Count - 1
                                     ' Minutes become hours, so 450 minutes gives 7.5.
@@ -139,7 +139,7 @@ Public Class clExportEmploymentInnovations
                                             End If
                                         End If
 
-                                        Lines = Lines & LeaveDBCode & "," & stfUse(UseStaff).ExternalPayrollCode & "," & If(Mappings.CompanyFiles(CompanyFileIndex).CompanyFile Is Nothing OrElse Mappings.CompanyFiles(CompanyFileIndex).CompanyFile = "", "BridaTo", Mappings.CompanyFiles(CompanyFileIndex).CompanyFile) & "," & If(JobCode = "", "", "Job:" & JobCode) & "," & LeaveIndicator & "," & Hours & "," & Wage & "," & If(StartTime.ToString = "#00:00:00#", "", StartTime.ToString("H:mm")) & "," & If(EndTime.ToString = "#00:00:00#", "", EndTime.ToString("H:mm")) & "," & Now.Date.ToString("dd/MM/yyyy")
+                                        Lines = Lines & LeaveDBCode & "," & stfUse(UseStaff).ExternalPayrollCode & "," & If(Mappings.CompanyFiles(CompanyFileIndex).CompanyFile Is Nothing OrElse Mappings.CompanyFiles(CompanyFileIndex).CompanyFile = "", "BridaTo", Mappings.CompanyFiles(CompanyFileIndex).CompanyFile) & "," & If(JobCode = "", "", "Job:" & JobCode) & "," & LeaveIndicator & "," & Hours & "," & Wage & "," & If(StartTime = System.DateTime.MinValue, "", StartTime.ToString("H:mm")) & "," & If(EndTime = System.DateTime.MinValue, "", EndTime.ToString("H:mm")) & "," & Now.Date.ToString("dd/MM/yyyy")
                                     End If
                                 Next
                             End If
@@ -311,7 +311,7 @@ Public Class clExportEmploymentInnovations
                                     End If
                                 End If
 
-                                Lines = Lines & LeaveDBCode & "," & stfUse.Items(UseStaff).ExternalPayrollCode & "," & If(GarvidexDBName Is Nothing OrElse GarvidexDBName = "", "BridaTo", GarvidexDBName) & "," & If(JobCode = "", "", "Job:" & JobCode) & "," & LeaveIndicator & "," & Hours & "," & Wage & "," & If(StartTime.ToString = "#00:00:00#", "", StartTime.ToString("H:mm")) & "," & If(EndTime.ToString = "#00:00:00#", "", EndTime.ToString("H:mm")) & "," & Now.Date.ToString("dd/MM/yyyy")
+                                Lines = Lines & LeaveDBCode & "," & stfUse.Items(UseStaff).ExternalPayrollCode & "," & If(GarvidexDBName Is Nothing OrElse GarvidexDBName = "", "BridaTo", GarvidexDBName) & "," & If(JobCode = "", "", "Job:" & JobCode) & "," & LeaveIndicator & "," & Hours & "," & Wage & "," & If(StartTime = System.DateTime.MinValue, "", StartTime.ToString("H:mm")) & "," & If(EndTime = System.DateTime.MinValue, "", EndTime.ToString("H:mm")) & "," & Now.Date.ToString("dd/MM/yyyy")
                             Next
                         Next
                     End If
