@@ -260,11 +260,12 @@ Public Class clExportLandmark
                 ' Role columns are written per day run by the helper. rowNo is passed ByRef, so
                 ' the helper advances it by the number of lines it writes.
                 If useSubmit.Columns(ColNo).AssignAsRole Then
-                    If writeTimeFilesLandmark <> "" Then
+                    Dim RoleLines As String = buildTimeColumnDayTypeOutputLine(PeriodStartDate, useSubmit.Rows(rowLoop), useSubmit.Columns(ColNo).Name, stfUse(staffIndex).ExternalPayrollCode, PayGroup.Columns(ColumnIndex).PayrollCode, SiteRunNumber, rowNo)
+                    If writeTimeFilesLandmark <> "" AndAlso RoleLines <> "" Then
                         writeTimeFilesLandmark = writeTimeFilesLandmark & StringTable.StringTable.GetMessageText(4824)
                     End If
 
-                    writeTimeFilesLandmark = writeTimeFilesLandmark & buildTimeColumnDayTypeOutputLine(PeriodStartDate, useSubmit.Rows(rowLoop), useSubmit.Columns(ColNo).Name, stfUse(staffIndex).ExternalPayrollCode, PayGroup.Columns(ColumnIndex).PayrollCode, SiteRunNumber, rowNo)
+                    writeTimeFilesLandmark = writeTimeFilesLandmark & RoleLines
                     Continue For
                 End If
 
@@ -391,11 +392,12 @@ Public Class clExportLandmark
                 Dim RoleCostString = useSubmit.Rows(rowLoop).GetColumnWage(ColNo, False, useSubmit.Columns, siteCustomisedAward, -1, New List(Of String))
 
                 If useSubmit.Columns(ColNo).AssignAsRole Then
-                    If writeTimeFilesLandmarkAPI2 <> "" Then
+                    Dim RoleLines As String = buildTimeColumnDayTypeOutputLine(PeriodStartDate, useSubmit.Rows(rowLoop), useSubmit.Columns(ColNo).Name, thisStaffMember.ExternalPayrollCode, SitePayGroup.Columns(ColumnIndex).PayrollCode, SiteRunNumber, rowNo)
+                    If writeTimeFilesLandmarkAPI2 <> "" AndAlso RoleLines <> "" Then
                         writeTimeFilesLandmarkAPI2 = writeTimeFilesLandmarkAPI2 & StringTable.StringTable.GetMessageText(4824)
                     End If
 
-                    writeTimeFilesLandmarkAPI2 = writeTimeFilesLandmarkAPI2 & buildTimeColumnDayTypeOutputLine(PeriodStartDate, useSubmit.Rows(rowLoop), useSubmit.Columns(ColNo).Name, thisStaffMember.ExternalPayrollCode, SitePayGroup.Columns(ColumnIndex).PayrollCode, SiteRunNumber, rowNo)
+                    writeTimeFilesLandmarkAPI2 = writeTimeFilesLandmarkAPI2 & RoleLines
                     Continue For
                 End If
 
