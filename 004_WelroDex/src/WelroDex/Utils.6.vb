@@ -30,7 +30,7 @@ Partial Public Class Utils
         If X.Minutes >= 1 Then
             R = Replace(R, "XMinutesX", X.Minutes)
         Else
-            R = Mid(R, InStr(R, "Minutes") + 8)
+            R = If(X.Days >= 1 OrElse X.Hours >= 1, Left(R, Math.Max(InStr(R, "XMinutesX") - 1, 0)), "") & Mid(R, InStr(R, "Minutes") + 8)
         End If
 
         ' Seconds are filled in even when zero.
