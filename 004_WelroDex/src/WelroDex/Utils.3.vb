@@ -75,6 +75,7 @@ Partial Public Class Utils
         ' Saving to XML and reading it back gives the new grid its own columns, rows and data.
         FromGrid.WriteXml(TempFile)
         ToGrid.ReadXml(TempFile)
+        File.Delete(TempFile)
         CopyFlexGrid = ToGrid
 
     End Function
@@ -160,6 +161,8 @@ Partial Public Class Utils
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(ParentForm, ex.Message, MsgBoxStyle.OkOnly, Nothing)
             GetoleDataSet = Nothing
+        Finally
+            If CopyCon Then CON_OLE.Dispose()
         End Try
 
     End Function
@@ -196,6 +199,8 @@ Partial Public Class Utils
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(ParentForm, ex.Message, MsgBoxStyle.OkOnly, Nothing)
             GetDataSet = Nothing
+        Finally
+            If copycon Then CON_OLE.Dispose()
         End Try
 
     End Function
