@@ -262,17 +262,20 @@ Partial Public Class Utils
             olecmd.CommandTimeout = 0
             olecmd.Connection = CType(DBCon, OleDb.OleDbConnection)
             OleRst = olecmd.ExecuteReader
-            If OleRst.HasRows Then
-                OleRst.Read()
-                If Not IsDBNull(OleRst(0)) Then
-                    GetValue = CStr(OleRst(0))
+            Try
+                If OleRst.HasRows Then
+                    OleRst.Read()
+                    If Not IsDBNull(OleRst(0)) Then
+                        GetValue = CStr(OleRst(0))
+                    Else
+                        GetValue = ""
+                    End If
                 Else
-                    GetValue = ""
+                    GetValue = Nothing
                 End If
-            Else
-                GetValue = Nothing
-            End If
-            OleRst.Close()
+            Finally
+                OleRst.Close()
+            End Try
         Else
             GetValue = ""
         End If
