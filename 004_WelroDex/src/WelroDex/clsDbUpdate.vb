@@ -237,6 +237,8 @@ Namespace WelroDex
             ' Only the original message survives, prefixed with the table name; the exception type
             ' is lost.
             Throw New Exception(FullTableName & " | " & ex.Message)
+        Finally
+            If copycon = True Then scon.Dispose()
         End Try
     End Function
 
