@@ -64,6 +64,7 @@ Partial Public Class frmJobsByRole
         FromGrd.WriteXml(strSavefFile)
 
         toGrd.ReadXml(strSavefFile)
+        System.IO.File.Delete(strSavefFile)
 
     End Sub
 

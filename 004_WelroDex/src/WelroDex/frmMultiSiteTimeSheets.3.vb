@@ -76,6 +76,9 @@ Partial Public Class frmMultiSiteTimeSheets
         stmpfile1 = stmpfile & StringTable.StringTable.GetMessageText(510600)
         FromGrd.WriteXml(stmpfile1)
         toGrd.ReadXml(stmpfile1)
+        ' Both the scratch file and the empty .tmp file that GetTempFileName made are removed.
+        System.IO.File.Delete(stmpfile1)
+        System.IO.File.Delete(stmpfile & "tmp")
     End Sub
 
     Public Sub RefreshInfo()
