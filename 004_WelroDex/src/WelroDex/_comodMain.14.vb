@@ -266,6 +266,7 @@ Partial Public Module _comodMain
 
                 If ShowDollarTotals Then
                     awdUse = ApplyCustomisedAward(mSubUse, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward)
+                    sngW = 0
                     If _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS) OrElse (imSt <> -1 AndAlso Not IsEntryFlagged(mStaff(imSt))) Then
                         If Department = "" Then
                             sngW = mSubUse.Rows(icSR).GetColumnWage(icCN, False, mSubUse.Columns, awdUse, -1, New List(Of String))
