@@ -42,7 +42,9 @@ Partial Public Module _comodMain
             ElseIf S.EndTime > Split.StartTime Then
                 If S.EndTime <= Split.EndTime Then
                     S.EndTime = Split.StartTime
-                    NewSplitList.Add(S)
+                    If S.StartTime <> S.EndTime Then
+                        NewSplitList.Add(S)
+                    End If
                 Else
                     ' An existing segment that spans the whole new one becomes two pieces. For
                     ' example, existing 08:00-17:00 with new 12:00-13:00 gives 08:00-12:00 and
@@ -51,7 +53,9 @@ Partial Public Module _comodMain
                     ModS.EndTime = Split.StartTime
                     S.StartTime = Split.EndTime
                     NewSplitList.Add(S)
-                    NewSplitList.Add(ModS)
+                    If ModS.StartTime <> ModS.EndTime Then
+                        NewSplitList.Add(ModS)
+                    End If
                 End If
             Else
                 ' Segments ending at or before the new start are kept unchanged.
@@ -104,13 +108,17 @@ Partial Public Module _comodMain
             ElseIf S.EndTime > Split.Span.StartTime.ToDate(OnDate, False) Then
                 If S.EndTime <= Split.Span.EndTime.ToDate(OnDate, False) Then
                     S.EndTime = Split.Span.StartTime.ToDate(OnDate, False)
-                    NewSplitList.Add(S)
+                    If S.StartTime <> S.EndTime Then
+                        NewSplitList.Add(S)
+                    End If
                 Else
                     ModS = Clone(S)
                     ModS.EndTime = Split.Span.StartTime.ToDate(OnDate, False)
                     S.StartTime = Split.Span.EndTime.ToDate(OnDate, False)
                     NewSplitList.Add(S)
-                    NewSplitList.Add(ModS)
+                    If ModS.StartTime <> ModS.EndTime Then
+                        NewSplitList.Add(ModS)
+                    End If
                 End If
             Else
                 NewSplitList.Add(S)
@@ -155,13 +163,17 @@ Partial Public Module _comodMain
             ElseIf S.Span.EndTime > Split.Span.StartTime Then
                 If S.Span.EndTime <= Split.Span.EndTime Then
                     S.Span.EndTime = Split.Span.StartTime
-                    AddSplit(NewSplitList, S)
+                    If S.Span.StartTime <> S.Span.EndTime Then
+                        AddSplit(NewSplitList, S)
+                    End If
                 Else
                     ModS = Clone(S)
                     ModS.Span.EndTime = Split.Span.StartTime
                     S.Span.StartTime = Split.Span.EndTime
                     AddSplit(NewSplitList, S)
-                    AddSplit(NewSplitList, ModS)
+                    If ModS.Span.StartTime <> ModS.Span.EndTime Then
+                        AddSplit(NewSplitList, ModS)
+                    End If
                 End If
             Else
                 NewSplitList.Add(S)
