@@ -163,9 +163,9 @@ Partial Module RosterHelpers
                 Exit For
             End If
         Next
-        ' Expects the server at argument 0, the site at 3 and the password at 4, so any arguments
-        ' at all means at least five.
-        If My.Application.CommandLineArgs.Count > 0 Then
+        ' Expects the server at argument 0, the site at 3 and the password at 4, so they are read
+        ' only when at least five arguments are given.
+        If My.Application.CommandLineArgs.Count > 4 Then
             server = My.Application.CommandLineArgs(0)
             siteName = My.Application.CommandLineArgs(3)
             password = My.Application.CommandLineArgs(4)

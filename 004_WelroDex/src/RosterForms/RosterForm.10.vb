@@ -46,7 +46,7 @@ Partial Friend Class RosterForm
                 Dim sApiSecret As String = _comodFiles.AppCredentials.APISecret
             End If
 
-            If My.Application.CommandLineArgs.Count <> 0 Then
+            If My.Application.CommandLineArgs.Count > 4 Then
                 sServer = My.Application.CommandLineArgs(0)
                 sUsername = My.Application.CommandLineArgs(3)
                 sInstallCode = My.Application.CommandLineArgs(4)

@@ -132,9 +132,8 @@ Partial Friend Class RosterEditor
 
             sInstallCode = _comodFiles.AppCredentials.InstallCode
 
-            ' When any command-line arguments are given, indexes 0, 3 and 4 are read, so at least
-            ' five are required.
-            If My.Application.CommandLineArgs.Count <> 0 Then
+            ' When at least five command-line arguments are given, indexes 0, 3 and 4 are read.
+            If My.Application.CommandLineArgs.Count > 4 Then
                 sServer = My.Application.CommandLineArgs(0)
                 sUsername = My.Application.CommandLineArgs(3)
                 sInstallCode = My.Application.CommandLineArgs(4)

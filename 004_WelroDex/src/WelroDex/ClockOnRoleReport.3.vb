@@ -23,9 +23,8 @@ Partial Public Class ClockOnRoleReport
     Dim oStaffList As New ObsaTo.Core.StaffList
     Dim oStaffExt As clStaffExt = Nothing
 
-    ' When any argument is given, indexes 0, 3 and 4 are read, so at least five arguments are
-    ' expected.
-    If My.Application.CommandLineArgs.Count > 0 Then
+    ' When at least five arguments are given, indexes 0, 3 and 4 are read.
+    If My.Application.CommandLineArgs.Count > 4 Then
       sServer = My.Application.CommandLineArgs(0)
       sUsername = My.Application.CommandLineArgs(3)
       sInstallCode = My.Application.CommandLineArgs(4)

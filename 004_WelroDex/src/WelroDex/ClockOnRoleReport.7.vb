@@ -71,9 +71,9 @@ Partial Public Class ClockOnRoleReport
             Dim sCode As String = AppCredentials.InstallCode
             Dim sDB As clGarviDexSettings = GarviDex
 
-            ' If any command-line arguments are given, at least five are expected, because indexes
-            ' 3 and 4 are read.
-            If My.Application.CommandLineArgs.Count > 0 Then
+            ' Indexes 3 and 4 are read, so the command-line arguments are used only when at least
+            ' five are given.
+            If My.Application.CommandLineArgs.Count > 4 Then
                 sServer = My.Application.CommandLineArgs(0)
                 sUser = My.Application.CommandLineArgs(3)
                 sCode = My.Application.CommandLineArgs(4)

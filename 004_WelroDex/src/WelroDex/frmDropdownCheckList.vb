@@ -145,9 +145,9 @@ Public Class frmDropdownCheckList
             userName = _comodFiles.AppCredentials.Username
             installCode = _comodFiles.AppCredentials.InstallCode
 
-            ' Any command-line arguments replace the stored credentials, and at least 5 are then
-            ' required because indexes 3 and 4 are read.
-            If My.Application.CommandLineArgs.Count <> 0 Then
+            ' At least 5 command-line arguments replace the stored credentials, since indexes 3 and
+            ' 4 are read.
+            If My.Application.CommandLineArgs.Count > 4 Then
                 server = My.Application.CommandLineArgs(0)
                 userName = My.Application.CommandLineArgs(3)
                 installCode = My.Application.CommandLineArgs(4)

@@ -119,9 +119,9 @@ Partial Public Class frmExceptionReport
                 strServer = _comodFiles.AppCredentials.Server
                 strUsername = _comodFiles.AppCredentials.Username
                 strInstallCode = _comodFiles.AppCredentials.InstallCode
-                ' Any command line argument replaces the stored credentials. Indexes 0, 3 and 4
-                ' are read, so at least five arguments are then required.
-                If My.Application.CommandLineArgs.Count > 0 Then
+                ' Five or more command line arguments replace the stored credentials. Indexes 0, 3
+                ' and 4 are read.
+                If My.Application.CommandLineArgs.Count > 4 Then
                     strServer = My.Application.CommandLineArgs(0)
                     strUsername = My.Application.CommandLineArgs(3)
                     strInstallCode = My.Application.CommandLineArgs(4)

@@ -156,9 +156,9 @@ Partial Public Class frmExceptionReport
             Dim installCode = _comodFiles.AppCredentials.InstallCode
             Dim vendorInfo = _comodFiles.GarviDex
 
-            ' When any argument is given, at least five are expected, since indexes 3 and 4 are
+            ' Arguments are read only when at least five are given, since indexes 3 and 4 are
             ' read.
-            If (My.Application.CommandLineArgs.Count > 0) Then
+            If (My.Application.CommandLineArgs.Count > 4) Then
 
                 sname = My.Application.CommandLineArgs(0)
                 username = My.Application.CommandLineArgs(3)

@@ -34,9 +34,9 @@ Partial Public Class frmExportStaffToXL
 
         Dim server As String = AppCredentials.Server
         Dim UserName As String = AppCredentials.Username
-        ' When any argument is given, at least five are expected, because indexes 3 and 4 are
+        ' Arguments are read only when at least five are given, because indexes 3 and 4 are
         ' read.
-        If My.Application.CommandLineArgs.Count > 0 Then
+        If My.Application.CommandLineArgs.Count > 4 Then
             server = My.Application.CommandLineArgs(0)
             UserName = My.Application.CommandLineArgs(3)
             Dim dbs As String = My.Application.CommandLineArgs(4)

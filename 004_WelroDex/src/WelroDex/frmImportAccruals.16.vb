@@ -169,10 +169,10 @@ Partial Public Class frmImportAccruals
             End If
 
             ' The site name used to look up staff codes comes from the fourth command-line
-            ' argument when any are given, from the resolved site at a payroll bureau, and
+            ' argument when there is one, from the resolved site at a payroll bureau, and
             ' otherwise from the session user name.
             sSiteName = ""
-            If My.Application.CommandLineArgs.Count <> 0 Then
+            If My.Application.CommandLineArgs.Count > 3 Then
                 sSiteName = My.Application.CommandLineArgs(3)
             ElseIf _garviDexSettings.CentralisedPayrollBureau AndAlso _garviDexSettings.ThisLocationIsPayrollBureau Then
                 sSiteName = _garviDexSettings.Sites(iSiteIndex).SiteName

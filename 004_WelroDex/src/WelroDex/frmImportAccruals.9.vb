@@ -134,7 +134,7 @@ CheckFileType:
                 siteIdx = 0
             End If
 
-            If My.Application.CommandLineArgs.Count <> 0 Then
+            If My.Application.CommandLineArgs.Count > 3 Then
                 efiletype = My.Application.CommandLineArgs(3)
             ElseIf _garviDexSettings.CentralisedPayrollBureau AndAlso _garviDexSettings.ThisLocationIsPayrollBureau Then
                 efiletype = _garviDexSettings.Sites(siteIdx).SiteName

@@ -111,9 +111,9 @@ Partial Public Class frmJobsByRole
                 strSiteUser = _comodFiles.AppCredentials.Username
                 strInstallCode = _comodFiles.AppCredentials.InstallCode
 
-                ' Command-line arguments replace the stored credentials and need at least five
-                ' entries.
-                If (My.Application.CommandLineArgs.Count > 0) Then
+                ' Command-line arguments replace the stored credentials when there are at least
+                ' five entries.
+                If (My.Application.CommandLineArgs.Count > 4) Then
 
                     strServer = My.Application.CommandLineArgs(0)
                     strSiteUser = My.Application.CommandLineArgs(3)

@@ -40,9 +40,9 @@ Partial Public Class frmJobsByRole
         Dim InstallCode As String = _comodFiles.AppCredentials.InstallCode
         Dim GarviDex As clGarviDexSettings = _comodFiles.GarviDex
 
-        ' With any command-line arguments, at least five are expected: index 0 replaces the server
-        ' and index 3 replaces the username.
-        If My.Application.CommandLineArgs.Count > 0 Then
+        ' With at least five command-line arguments, index 0 replaces the server and index 3
+        ' replaces the username.
+        If My.Application.CommandLineArgs.Count > 4 Then
             Server = My.Application.CommandLineArgs(0)
             Username = My.Application.CommandLineArgs(3)
             Dim SiteKey As String = My.Application.CommandLineArgs(4)

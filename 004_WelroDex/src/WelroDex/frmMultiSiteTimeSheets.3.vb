@@ -149,9 +149,9 @@ Partial Public Class frmMultiSiteTimeSheets
                 ServerName = _comodFiles.AppCredentials.Server
                 UName = _comodFiles.AppCredentials.Username
                 SiteInstallCode = _comodFiles.AppCredentials.InstallCode
-                ' When any command-line arguments are given, arguments 0, 3 and 4 replace the
-                ' server, user and install code. At least five arguments are then required.
-                If My.Application.CommandLineArgs.Count > 0 Then
+                ' When at least five command-line arguments are given, arguments 0, 3 and 4
+                ' replace the server, user and install code.
+                If My.Application.CommandLineArgs.Count > 4 Then
                     ServerName = My.Application.CommandLineArgs(0)
                     UName = My.Application.CommandLineArgs(3)
                     SiteInstallCode = My.Application.CommandLineArgs(4)

@@ -27,9 +27,9 @@ Partial Public Class frmMultiSiteTimeSheets
         Dim installCode = _comodFiles.AppCredentials.InstallCode
         Dim softwareName = _comodFiles.GarviDex
 
-        ' Any command-line argument replaces the stored credentials. Indexes 0, 3 and 4 are read,
-        ' so at least five arguments must be given.
-        If My.Application.CommandLineArgs.Count > 0 Then
+        ' Five or more command-line arguments replace the stored credentials. Indexes 0, 3 and 4
+        ' are read.
+        If My.Application.CommandLineArgs.Count > 4 Then
             server = My.Application.CommandLineArgs(0)
             userName = My.Application.CommandLineArgs(3)
             installCode = My.Application.CommandLineArgs(4)

@@ -88,9 +88,9 @@ Public Class frmMultipleDropdownList
             ste = AppCredentials.Username
             sty = AppCredentials.InstallCode
 
-            ' Any command-line arguments override the credentials, and then at least five must be
-            ' present because indices 3 and 4 are read.
-            If My.Application.CommandLineArgs.Count <> 0 Then
+            ' At least five command-line arguments override the credentials, because indices 3 and
+            ' 4 are read.
+            If My.Application.CommandLineArgs.Count > 4 Then
                 svr = My.Application.CommandLineArgs(0)
                 ste = My.Application.CommandLineArgs(3)
                 sty = My.Application.CommandLineArgs(4)

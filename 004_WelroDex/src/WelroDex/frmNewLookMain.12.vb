@@ -154,9 +154,9 @@ Partial Public Class frmNewLookMain
         strUsername = _comodFiles.AppCredentials.Username
         strInstallCode = _comodFiles.AppCredentials.InstallCode
 
-        ' If any command-line arguments are present, at least five are expected. Indices 0, 3 and
-        ' 4 give the server, username and install code.
-        If GetReadOnlyCount(GetApplication().CommandLineArgs) <> 0 Then
+        ' If at least five command-line arguments are present, indices 0, 3 and 4 give the
+        ' server, username and install code.
+        If GetReadOnlyCount(GetApplication().CommandLineArgs) > 4 Then
             strServer = My.Application.CommandLineArgs(0)
             strUsername = GetApplication().CommandLineArgs(3)
             strInstallCode = My.Application.CommandLineArgs(4)

@@ -94,8 +94,8 @@ Public Class frmSampleNewReport
 
 		ShowTotalsAtTop = True
 
-		' Arguments are read only when at least one is present. Indexes 0, 3 and 4 are used.
-		If My.Application.CommandLineArgs.Count > 0 Then
+		' Arguments are read only when at least five are present. Indexes 0, 3 and 4 are used.
+		If My.Application.CommandLineArgs.Count > 4 Then
 			LoginID = My.Application.CommandLineArgs(0)
 			CountryCode = My.Application.CommandLineArgs(3)
 			CountryName = My.Application.CommandLineArgs(4)

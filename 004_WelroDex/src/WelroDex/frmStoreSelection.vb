@@ -63,9 +63,9 @@ Public Class frmStoreSelection
             username = _comodFiles.AppCredentials.Username
             installCode = _comodFiles.AppCredentials.InstallCode
 
-            ' Any command-line arguments override stored credentials and then need at least five
+            ' Command-line arguments override stored credentials when there are at least five
             ' entries, since indexes 0, 3 and 4 are read.
-            If My.Application.CommandLineArgs.Count <> 0 Then
+            If My.Application.CommandLineArgs.Count > 4 Then
                 server = My.Application.CommandLineArgs(0)
                 username = My.Application.CommandLineArgs(3)
                 installCode = My.Application.CommandLineArgs(4)

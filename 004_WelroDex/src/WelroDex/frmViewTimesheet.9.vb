@@ -85,9 +85,9 @@ Partial Public Class frmViewTimesheet
       server = _comodFiles.AppCredentials.Server
       userAndPassword = modSession.Username
       timesheetPassword = ""
-      ' When any command-line arguments are given, at least five are expected: index 0 is the
-      ' server, 3 the username and 4 the timesheet password.
-      If My.Application.CommandLineArgs.Count <> 0 Then
+      ' When at least five command-line arguments are given, index 0 is the server, 3 the
+      ' username and 4 the timesheet password.
+      If My.Application.CommandLineArgs.Count > 4 Then
         server = My.Application.CommandLineArgs(0)
         userAndPassword = My.Application.CommandLineArgs(3)
         timesheetPassword = My.Application.CommandLineArgs(4)

@@ -29,9 +29,9 @@ Partial Public Class hrstatistics
         MainUser = _comodFiles.AppCredentials.Username ' Access Username
         InstallCode = _comodFiles.AppCredentials.InstallCode
         Dim softwareName = _comodFiles.GarviDex
-        ' When arguments are given, positions 0, 3 and 4 replace the stored server, user and
-        ' install code.
-        If My.Application.CommandLineArgs.Count > 0 Then
+        ' When at least five arguments are given, positions 0, 3 and 4 replace the stored
+        ' server, user and install code.
+        If My.Application.CommandLineArgs.Count > 4 Then
             MainServer = My.Application.CommandLineArgs(0)
             MainUser = My.Application.CommandLineArgs(3)
             InstallCode = My.Application.CommandLineArgs(4)

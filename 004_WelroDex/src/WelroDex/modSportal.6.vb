@@ -130,9 +130,9 @@ Partial Public Module modSportal
         Dim Server As String = AppCredentials.Server
         Dim Username As String = AppCredentials.Username
         Dim InstallCode As String = AppCredentials.InstallCode
-        ' Any argument at all means arguments 3 and 4 are read too, so fewer than five arguments
-        ' raises an exception. Arguments 1 and 2 are not used here.
-        If My.Application.CommandLineArgs.Count > 0 Then
+        ' Arguments 0, 3 and 4 are read only when at least five are given. Arguments 1 and 2 are
+        ' not used here.
+        If My.Application.CommandLineArgs.Count > 4 Then
             Server = My.Application.CommandLineArgs.Item(0)
             Username = My.Application.CommandLineArgs.Item(3)
             InstallCode = My.Application.CommandLineArgs.Item(4)
