@@ -467,7 +467,7 @@ Partial Public Module _comodMain
     End Function
 
     Private Sub ClearSplits(ByVal splits As Object)
-        DirectCast(splits, System.Collections.IList).Clear()
+        DirectCast(splits, ObsaTo.Core.APIIDList(Of ObsaTo.Core.Roster.Split)).Clear()
     End Sub
 
     Private Function GetRosterSplitCount(ByVal splits As Object) As Integer
