@@ -403,4 +403,38 @@ Public Class PayrollExportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The timesheet summary printed with the payroll (SummaryData) leaves the wage of a member hidden
+    ''' from non-admins blank for a user without admin financials, and its wage total holds only the
+    ''' wages it shows.
+    ''' </summary>
+    <Fact>
+    Public Sub SummaryWageTotalHoldsOnlyTheWagesTheUserMaySee()
+        Dim dir = TempDir()
+        Dim access = _comodFiles.Access
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            staff.Items.Add(Person("2", "E200"))
+            staff.Items(1).HideFromNonAdminUsers = True
+            ' Monday's 8 hours in the last column, OT15: 360 for member 1 and 300 for member 2.
+            Dim sub1 = Submitted(dir, staff, 0, 1, 480)
+            sub1.Columns(1).UseInBudgetCalcs = True
+            For Each row In sub1.Rows
+                row.Days(0).PaidSplits(0).rawTSColumns(1).rawBeforeBonus = If(row.StaffCode = "1", 360, 300)
+            Next
+            _comodFiles.Access = New clAccess
+            _comodFiles.GlobalSettings = New clGlobalSettings
+
+            Dim section = _comodMain.SummaryData("harbourcafe", Monday, sub1.Staff, "Harbour Cafe", False, sub1, _comodFiles.Groups.GetPayGroupAt(Monday), "", True, True, True, False, False, False)
+
+            ' The last cell of the totals line is the wage total.
+            Dim totals = section.Rows(section.Rows.Count - 1)
+            Assert.Equal(360.0, CDbl(totals.Cells(totals.Cells.Count - 1).Body.Text))
+        Finally
+            _comodFiles.Access = access
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class

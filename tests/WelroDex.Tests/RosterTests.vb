@@ -270,4 +270,28 @@ Public Class RosterTests
         Assert.Equal(Monday.AddHours(22), d.Shifts(0).Splits(0).StartTime)
     End Sub
 
+    ''' <summary>Leave put into a rostered shift (CombineSplitAPI, as the leave handler and the leave forms call it) takes the place of the segments it covers, with no empty or back-to-front piece left.</summary>
+    <Fact>
+    Public Sub LeaveCombinedIntoAShiftTakesThePlaceOfTheSegmentsItCovers()
+        Dim splits = Shift("1", Split(0, 9, 12), Split(0, 13, 15), Split(0, 17, 19)).Splits
+        _comodMain.CombineSplitAPI(splits, Split(0, 9, 17, "Shop", "Annual Leave"))
+        Assert.Equal({"9-17 Annual Leave", "17-19 "}, Enumerable.Range(0, splits.Count).Select(Function(i) splits(i).StartTime.Hour & "-" & splits(i).EndTime.Hour & " " & splits(i).Role))
+    End Sub
+
+    ''' <summary>Clock times merged in from the external location's file (MergeClockTimes, as the timesheet and end-of-day forms call it) add the clock-out the member's entry lacks, also where that entry holds its clock-in twice.</summary>
+    <Fact>
+    Public Sub MergedClockFileAddsTheClockOutBesideADoubledClockIn()
+        Dim staff As New clStaff
+        staff.Add(New clStaff.Entry With {.Code = "1", .FirstName = "Ann", .Surname = "Lee", .PayGroup = "Casual"})
+        Dim site As New clClockTimes, external As New clClockTimes
+        Dim mine = site.Days(0).Entries.Add("1")
+        mine.ClockTimes.Add(New clClockTimes.clClock(New clTime(9, 0), "Shop", True, False, 0, Nothing))
+        mine.ClockTimes.Add(New clClockTimes.clClock(New clTime(9, 0), "Shop", True, False, 0, Nothing))
+        Dim theirs = external.Days(0).Entries.Add("1")
+        theirs.ClockTimes.Add(New clClockTimes.clClock(New clTime(9, 0), "Shop", True, False, 0, Nothing))
+        theirs.ClockTimes.Add(New clClockTimes.clClock(New clTime(17, 0), "Shop", False, False, 0, Nothing))
+        Dim merged = _comodMain.MergeClockTimes(staff, site, external)
+        Assert.Equal({540, 540, 1020}, merged.Days(0).Entries(0).ClockTimes.Select(Function(c) c.Time.MinutesSinceMidnight))
+    End Sub
+
 End Class
