@@ -356,7 +356,7 @@ Public Class clAccess
     Public Function MainSiteIsAvailable() As Boolean
         If mbIsSystemEngineer Then Return True
         If LoggedInUserIndex = -1 Then Return False
-        If LoggedInUserIndex <= Users.Count Then
+        If LoggedInUserIndex < Users.Count Then
 
             Return Not Users(LoggedInUserIndex).MainSiteUnavailable
         End If
@@ -415,7 +415,7 @@ Public Class clAccess
             If LoggedInUserIndex = -1 Then
                 Return ""
             End If
-            If LoggedInUserIndex > Users.Count Then
+            If LoggedInUserIndex >= Users.Count Then
                 Return ""
             End If
             Return Users(LoggedInUserIndex).EmailForgot
@@ -427,7 +427,7 @@ Public Class clAccess
             If LoggedInUserIndex = -1 Then
                 Exit Property
             End If
-            If LoggedInUserIndex > Users.Count Then
+            If LoggedInUserIndex >= Users.Count Then
                 Exit Property
             End If
             Users(LoggedInUserIndex).EmailForgot = value
@@ -436,14 +436,14 @@ Public Class clAccess
 
     Public Property UserName() As String
         Get
-            If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex <= Users.Count Then
+            If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex < Users.Count Then
                 Return Users(LoggedInUserIndex).Username
             End If
             Return ""
         End Get
         Set(value As String)
             If LoggedInUserIndex = -1 Then Exit Property
-            If LoggedInUserIndex <= Users.Count Then
+            If LoggedInUserIndex < Users.Count Then
                 Users(LoggedInUserIndex).Username = value
             End If
         End Set
@@ -451,14 +451,14 @@ Public Class clAccess
 
     Public Property Password() As String
         Get
-            If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex <= Users.Count Then
+            If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex < Users.Count Then
                 Return Users(LoggedInUserIndex).Password
             End If
             Return ""
         End Get
         Set(value As String)
             If LoggedInUserIndex = -1 Then Exit Property
-            If LoggedInUserIndex <= Users.Count Then
+            If LoggedInUserIndex < Users.Count Then
                 Users(LoggedInUserIndex).Password = value
             End If
         End Set
