@@ -1024,7 +1024,7 @@ Namespace WelroDex
                             Dim filename As String = timesheetFiles.Item(Counter)
 
                             If File.Exists(filename) Then
-                                Dim attachment As New MemoryStream(File.ReadAllBytes(filename), 0, 0, False, True)
+                                Dim attachment As New MemoryStream(File.ReadAllBytes(filename), False)
                                 Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(filename, attachment))
                                 attachment.Close()
                             End If
@@ -1113,14 +1113,14 @@ Namespace WelroDex
                             End If
 
                             If File.Exists(FolderName + StringTable.StringTable.GetMessageText(17466) + filename) Then
-                                Dim attachment As New MemoryStream(File.ReadAllBytes(FolderName + StringTable.StringTable.GetMessageText(17466) + filename), 0, 0, False, True)
+                                Dim attachment As New MemoryStream(File.ReadAllBytes(FolderName + StringTable.StringTable.GetMessageText(17466) + filename), False)
                                 Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(filename, attachment))
                                 attachment.Close()
                             End If
 
                             For xCounter As Integer = 0 To AllSites.Count - 1
                                 If File.Exists(Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)) Then
-                                    Dim attachment As New MemoryStream(File.ReadAllBytes(Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), 0, 0, False, True)
+                                    Dim attachment As New MemoryStream(File.ReadAllBytes(Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), False)
                                     Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment((Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), attachment))
                                     attachment.Close()
                                 End If
@@ -1282,7 +1282,7 @@ Namespace WelroDex
                                         Dim filename As String = StringTable.StringTable.GetMessageText(170306) + PayrollItems.Item(Counter).FullSiteName + StringTable.StringTable.GetMessageText(5448) + PayrollItems.Item(Counter).StartDate.ToString(StringTable.StringTable.GetMessageText(148510)) + StringTable.StringTable.GetMessageText(26342)
                                         CsvAttachement = Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + filename
                                         If File.Exists(CsvAttachement) Then
-                                            Dim attachment As New MemoryStream(File.ReadAllBytes(CsvAttachement), 0, 0, False, True)
+                                            Dim attachment As New MemoryStream(File.ReadAllBytes(CsvAttachement), False)
                                             EmailMessage.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(filename, attachment))
                                             attachment.Close()
                                         End If
@@ -1290,7 +1290,7 @@ Namespace WelroDex
 
                                     For xCounter As Integer = 0 To ListOfAttachements.Count - 1
                                         If File.Exists(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)) Then
-                                            Dim attachment As New MemoryStream(File.ReadAllBytes(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), 0, 0, False, True)
+                                            Dim attachment As New MemoryStream(File.ReadAllBytes(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), False)
                                             EmailMessage.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342), attachment))
                                             attachment.Close()
                                         End If
