@@ -381,6 +381,35 @@ Public Class PayrollExportTests
     End Sub
 
     ''' <summary>
+    ''' With mappings kept by site (MYOBBySite), the employee card check finds a column mapped under
+    ''' the store's own name, or under the main site the store's payroll is run with, and so does
+    ''' not report it as unmapped.
+    ''' </summary>
+    <Fact>
+    Public Sub MappingsKeptBySiteAreFoundUnderTheStoreOrItsPayrollSite()
+        Dim staff As New Core.StaffList
+        staff.Items.Add(Person("1", "E100"))
+        Dim sub1 = Submitted(Path.GetTempPath, staff, 0, 0, 60)
+        _comodFiles.GarviDex.MYOBBySite = True
+        Dim payUse = _comodFiles.Groups.GetPayGroupAt(Monday)
+        ' The employee's card as read from the payroll: one hourly category.
+        Dim cards As New clDBEmpInfo
+        cards.Add("E100", "Lee", "Ann", False, 30, "Ordinary", True, 38, True, "Ordinary", "")
+        Dim card = cards(0)
+        For Each siteAndPayrollSite In {({"harbourcafe", ""}), ({"harbourcafe", "harbourmain"})}
+            Dim batch = If(siteAndPayrollSite(1) = "", siteAndPayrollSite(0), siteAndPayrollSite(1))
+            Dim mappings As New List(Of clGlobalSettings.MyobSettings.clMapping) From {New clGlobalSettings.MyobSettings.clMapping(batch, "Casual", "Ord", "Ordinary")}
+            Dim noMap = ""
+
+            Dim needs = card.NeedsWages(noMap, _comodFiles.GarviDex, payUse, New Core.CustomisedAward, New Core.PayDetails, Monday, "", staff.Items(0), sub1.Columns,
+                                        payUse.Groups.Single, sub1, mappings, siteAndPayrollSite(0), False, siteAndPayrollSite(1))
+
+            Assert.Equal("", noMap)
+            Assert.Equal("", needs)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' A worked column with no payroll mapping stops the export before any file is written, and the
     ''' message names the pay group and column (PerformExport shows it; ExportPayroll returns it).
     ''' </summary>

@@ -199,6 +199,37 @@ Public Class RosterTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Job 20: resequencing imported clock times (clAddClockTimes, two weeks loaded, business hours
+    ''' 06:00 to 07:00 next day, the default shift limit) moves a shift's clock-out after midnight
+    ''' back to its clock-in's day, in the middle of a week.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportedClockOutAfterMidnightJoinsItsShiftOnTheDayBefore()
+        Dim adder As New clAddClockTimes(0, New Core.Time(6, 0), New Core.Time(31, 0), 0, False, New Core.Time(5, 0))
+        Dim weeks As New List(Of clAddClockTimes.ClockDetails)
+        For w = 0 To 1
+            Dim start = Monday.AddDays(7 * w)
+            weeks.Add(New clAddClockTimes.ClockDetails(start, New Core.ClockTimes(start, start.AddDays(6)), New Core.ClockTimes(start, start.AddDays(6))))
+        Next
+        Dim days = weeks(0).API_ClockTimesToChange.Days
+        For Each t In {Monday.AddDays(1).AddHours(22), Monday.AddDays(2).AddHours(2)}
+            Dim e As New Core.ClockTimes.Entry With {.StaffId = 1}
+            e.Times.Add(New Core.ClockTimes.ClockTime With {.Time = t, .IsClockIn = True})
+            days(t.Date).Entries.Add(e)
+        Next
+
+        Member(adder, "ResequenceInsAndOutsAcrossDays", weeks, "1")
+
+        Assert.Equal(1, days(Monday.AddDays(1)).Entries.Count)
+        Dim tuesday = days(Monday.AddDays(1)).Entries(0).Times
+        Assert.Equal(2, tuesday.Count)
+        Assert.Equal({Monday.AddDays(1).AddHours(22), Monday.AddDays(2).AddHours(2)}, {tuesday(0).Time, tuesday(1).Time})
+        Assert.Equal({True, False}, {tuesday(0).IsClockIn, tuesday(1).IsClockIn})
+        Assert.Equal(0, days(Monday.AddDays(2)).Entries.Count)
+        Assert.True(weeks(0).touched)
+    End Sub
+
     ''' <summary>Job 14: the roster's alerts name a shift outside the member's availability and the week past their maximum hours.</summary>
     <Fact>
     Public Sub RosterAlertsNameUnavailableShiftsAndHoursOverTheMaximum()
