@@ -98,6 +98,8 @@ Partial Public Module _comodSerialise
     Public Function ReadUserSettingsAPI2_0(Form As Form, SiteName As String, ByRef outOrigUserSettings As UserSettings, ByRef outUserSettingsToChange As UserSettings, ReEnableControlsOnSuccess As Boolean, IgnoreWhenCentralEDitDepartments As Boolean) As Boolean
         ReadUserSettingsAPI2_0 = UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Read(Form, SiteName, outOrigUserSettings, outUserSettingsToChange, ReEnableControlsOnSuccess, False)
 
+        If ReadUserSettingsAPI2_0 = False Then Exit Function
+
         ' When set, the mappings are not read and GlobalSettings keeps its current value.
         If IgnoreWhenCentralEDitDepartments Then
 
