@@ -76,6 +76,7 @@ Partial Public Module _comodSerialise
         Dim ReadSubmittedToReturn As Boolean
         '
         ReadSubmittedToReturn = WelroDex.TimesheetUtilsv2_0.modAPITimesheetv2_0.Read(Form, SiteName, ObsaTo.Core.TimesheetType.ORIGINAL, StartDate, StartDate.AddDays(If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), outOrigTimesheetv2_0, outTimesheetToChangev2_0, ReEnableControlsOnSuccess)
+        If ReadSubmittedToReturn = False Then Return ReadSubmittedToReturn
         NumberOfRoles = 0
         'Take a temporary copy
         tomClearOutGroups = Nothing
