@@ -353,6 +353,7 @@ Partial Public Module _comodSerialise
         '*** Do this for both APIs
         ReadStaffAcrossSites = WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.Read(Form, SiteName, gbUsingSiteLevelDepartments, False, UserSettings.Clock.UseLocations,
                                                     outOrigStaff, outStaffToChange, ReEnableControlsOnSuccess, SuppressAllErrorMessages, False, False)
+        If ReadStaffAcrossSites = False Then Exit Function
         ' The printing copy comes from the changeable list, the same one StaffAPI is taken from
         ' below.
         outStaff = WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(outStaffToChange)
