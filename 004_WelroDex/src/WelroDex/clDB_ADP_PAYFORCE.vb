@@ -177,6 +177,8 @@ Partial Public Class clDB_ADP_PAYFORCE
     End Function
     Public Sub Rollback_Transaction_And_Finish_Current_Store(SiteName As String, FullSiteName As String) Implements IAppInfo.Rollback_Transaction_And_Finish_Current_Store
         'can't as I can't begin transaction as no file created.
+        ' The failed store's employees are dropped, so the next store does not write them.
+        csv = New PayrollBatch
     End Sub
     Public Function Start_Next_Store(SiteName As String, PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, payUse As clGroups.clPayGroup, FileName As String, UserID As String, Password As String, IsWeekly As Boolean, ByRef outError As String) As Boolean Implements IAppInfo.Start_Next_Store
         Return True

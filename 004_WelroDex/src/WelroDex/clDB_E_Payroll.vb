@@ -165,6 +165,8 @@ Public Class clDB_E_Payroll
         Return True
     End Function
     Public Sub Rollback_Transaction_And_Finish_Current_Store(SiteName As String, FullSiteName As String) Implements PayrollExporter.IAppInfo.Rollback_Transaction_And_Finish_Current_Store
+        ' The failed site's hours are dropped, so the next site's file does not hold them.
+        _store._payCodeGroups.Clear()
     End Sub
     Public Function Start_Next_Store(SiteName As String, PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, payUse As clGroups.clPayGroup, FileName As String, UserID As String, Password As String, IsWeekly As Boolean, ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Start_Next_Store
         Return True
