@@ -250,9 +250,9 @@ Public Class clDB_HR3_Text_File
     Public Function Finish_Current_Store(ByVal SiteName As String, ByVal FullSiteName As String, ByVal RunningParallel As Boolean, ByVal PayrollFormat As WelroDex.modEnums.enmPayrollFormat, ByVal Mappings As WelroDex.clGlobalSettings.MyobSettings, ByVal useSubmit As WelroDex.clSubmitted, ByVal Success As Boolean, ByVal ComparisonOnly As Boolean, ByVal Departments As WelroDex.clDepartments, ByVal Allowances As ObsaTo.Core.APIDictionaryList(Of String, ObsaTo.Core.Allowance), ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Finish_Current_Store
         Try
             ' The file name is the site name, then the start date plus 13 days when fortnightly or
-            ' 7 otherwise, then the fixed suffix. Two runs for the same site and period produce
+            ' 6 otherwise, then the fixed suffix. Two runs for the same site and period produce
             ' the same name.
-            Dim FileName As String = FullSiteName & "-" & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 7)), "yyyyMMdd") & "-TimeImportPay.csv"
+            Dim FileName As String = FullSiteName & "-" & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "yyyyMMdd") & "-TimeImportPay.csv"
             ' Append is False, so an existing file with the same name is replaced. ASCII encoding
             ' writes any non-ASCII character, such as an accented name, as '?'.
             My.Computer.FileSystem.WriteAllText(DB._outputPath & "\" & FileName, DB.BuildExportText(DB._periodEndDate, Mappings), False, System.Text.Encoding.ASCII)
