@@ -77,6 +77,28 @@ Public Class PayrollExportTests
             _comodMain.enumJobSplitType.NONE, False, True, False, False, False, "", True, False, True, False, New List(Of clGarviDexSettings.clDepartment), False, New clSiteSettings.clAllowances, dir}))
     End Function
 
+    ''' <summary>
+    ''' A run over several stores as PerformCentralExport makes it: the format's clDB_ class made and
+    ''' initialised on the folder once, then for each store (site, full name, payroll code, minutes
+    ''' worked on the first day) the site's state loaded and ExportPayroll run; the messages come back.
+    ''' </summary>
+    Private Shared Function ExportRun(dir As String, format As modEnums.enmPayrollFormat, myob As clGlobalSettings.MyobSettings, ParamArray stores As Object()()) As String()
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        Dim db = DirectCast(GetType(PayrollExporter).GetMethod("CreateDB", flags).Invoke(Nothing, {Nothing, format}), PayrollExporter.IAppInfo)
+        Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+        Dim messages As New List(Of String)
+        For Each store In stores
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", CStr(store(2))))
+            Dim sheet = Submitted(dir, staff, 0, 0, CInt(store(3)))
+            _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = "otherstore", .FullSiteName = "Other Store"})
+            _comodFiles.GarviDex.PayrollFormat = format
+            messages.Add(CStr(GetType(PayrollExporter).GetMethod("ExportPayroll", flags).Invoke(New PayrollExporter, New Object() {Nothing, db, False, _comodFiles.GarviDex, myob, staff, New Core.PayDetails, CStr(store(1)), CStr(store(0)), "", "", Monday, sheet, "", "", "",
+                _comodMain.enumJobSplitType.NONE, False, True, False, False, False, "", True, False, True, False, New List(Of clGarviDexSettings.clDepartment), False, New clSiteSettings.clAllowances, dir})))
+        Next
+        Return messages.ToArray
+    End Function
+
     ''' <summary>A PaysOnline export as RunPayrollExport calls PerformExport, with AllocTSToDay set; the file's lines.</summary>
     Private Shared Function AllocatedToDays(dir As String, staff As Core.StaffList, submitted As clSubmitted) As String()
         _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PAYS_ONLINE
@@ -462,6 +484,72 @@ Public Class PayrollExportTests
             Assert.Equal(360.0, CDbl(totals.Cells(totals.Cells.Count - 1).Body.Text))
         Finally
             _comodFiles.Access = access
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Crystel Payroll CSV: the stores of one run share the month's file, which keeps every store's
+    ''' lines under its header line, in the chosen folder.
+    ''' </summary>
+    <Fact>
+    Public Sub CrystelFileKeepsEveryStoreOfTheRunUnderItsHeader()
+        Dim dir = TempDir()
+        Try
+            Assert.Equal({"", ""}, ExportRun(dir, modEnums.enmPayrollFormat.CRYSTAL_PAYROLL_CSV, Mapped("Ord", "Ordinary"),
+                                             New Object() {"harbourcafe", "Harbour Cafe", "E100", 60}, New Object() {"otherstore", "Other Store", "E200", 90}))
+
+            Assert.Equal({"Employee,Date,Department,Hrs,Diff_Hrs,", "03/03/2025,Ann Lee,Ordinary,,,1", "03/03/2025,Ann Lee,Ordinary,,,1.5"},
+                         File.ReadAllLines(Path.Combine(dir, "Payroll March 2025.csv")))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>Accentis: each store of a run gets a file of its own lines only.</summary>
+    <Fact>
+    Public Sub AccentisFileOfALaterStoreHoldsOnlyThatStoresLines()
+        Dim dir = TempDir()
+        Try
+            Assert.Equal({"", ""}, ExportRun(dir, modEnums.enmPayrollFormat.ACCENTIS, Mapped("Ord", "ORD"),
+                                             New Object() {"harbourcafe", "Harbour Cafe", "E100", 60}, New Object() {"otherstore", "Other Store", "E200", 90}))
+
+            Assert.Equal({"E100,,03032025,,,,,1,,ORD,,30"}, File.ReadAllLines(Path.Combine(dir, "Harbour Cafe 09 Mar 2025.csv")))
+            Assert.Equal({"E200,,03032025,,,,,1.5,,ORD,,30"}, File.ReadAllLines(Path.Combine(dir, "Other Store 09 Mar 2025.csv")))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Employment Innovations: each column's hours on each day, in each department, is one record on
+    ''' a line of its own below the header line, with no empty lines between.
+    ''' </summary>
+    <Fact>
+    Public Sub EmploymentInnovationsWritesEachRecordOnItsOwnLine()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 450, 0, 1, 30, 1, 0, 480)
+            ' The first day's two splits are worked in two departments, each with one column's hours.
+            sub1.Rows(0).Days(0).PaidSplits(0).Department = "Kitchen"
+            sub1.Rows(0).Days(0).PaidSplits(1).Department = "Bar"
+            Dim myob = Mapped("Ord", "ORD", "OT15", "OT")
+            myob.CompanyFiles.Add(New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "harbourcafe", .CompanyFile = "HC"})
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.EMPLOYMENT_INNOVATIONS
+            ' The class takes the award of the site's pay group batch, which it names only with batches on.
+            _comodFiles.GarviDex.UsePayGroupBatches = True
+            _comodFiles.GarviDex.MYOBByBatch = True
+            _comodFiles.GarviDex.Sites(0).PayGroupBatch = ""
+
+            Assert.Equal("", ExportStore(dir, myob, staff, sub1, False, "Harbour Cafe"))
+
+            Dim lines = File.ReadAllLines(Directory.GetFiles(dir).Single)
+            Assert.Equal("Pay Employee No., Start Date, Start Time, End Date, End Time, Breaks, Rostered Hours, Activity Code, Shift Type, Shift Link, Site ID", lines(0))
+            ' Rate code, payroll code, company file, leave mark and hours of each record.
+            Assert.Equal({"ORD,E100,HC,,7.5", "OT,E100,HC,,0.5", "ORD,E100,HC,,8"}, lines.Skip(1).Select(Function(l) String.Join(",", l.Split(","c).Take(5))).ToArray)
+        Finally
             Directory.Delete(dir, True)
         End Try
     End Sub
