@@ -400,7 +400,7 @@ Public Class clDB_MYOB
 
         ' Two decimals are kept, so 23.456 is written as 23.46. RecordID goes into the SQL
         ' unquoted.
-        Rt = Format(Rate, "0.00")
+        Rt = Rate.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture)
 
         tp = "Insert Into [EmployeeData]"
         tp &= " ([Employee_Record_No], [Pay_Per_Cycle]) "
