@@ -580,16 +580,17 @@ Public Class clDB_MYOB
         ' both the user and the password, and Cancel returns False before any connection is made.
         If M.PromptCred Then
             'provide form to allow user to enter password
-            Dim frmPswd As New frmPromptCred(PayrollFormat)
+            Using frmPswd As New frmPromptCred(PayrollFormat)
 
-            frmPswd.ShowDialog(Form)
+                frmPswd.ShowDialog(Form)
 
-            If frmPswd.retCancelled Then
-                Return False
-            End If
+                If frmPswd.retCancelled Then
+                    Return False
+                End If
 
-            UserID = frmPswd.retUserID
-            dpass = frmPswd.retPassword
+                UserID = frmPswd.retUserID
+                dpass = frmPswd.retPassword
+            End Using
         End If
 
         tp = "HKEY_LOCAL_MACHINE\SOFTWARE\Classes\AppID\BridaTo Cloud Roster.exe"
