@@ -218,7 +218,9 @@ Public Class clDB_Norvotor
         Try
             My.Computer.FileSystem.WriteAllText(Path & "Roster_CloudPayroll_Arrow.txt", strXML, True, System.Text.Encoding.ASCII)
         Catch ex As Exception
+            outError = ex.Message
             MessageDialogs.MessageBoxCompat.ShowMessage(frmRef, "An error has occured:" & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            Return False
         End Try
         Return True
     End Function
@@ -240,12 +242,16 @@ Public Class clDB_Norvotor
         intSiteMapping = Mappings.IndexOfCompanyFile(SiteName)
         If intSiteMapping <> -1 Then
             SaveFileSiteName = Mappings.CompanyFiles(intSiteMapping).CompanyFile
+        Else
+            SaveFileSiteName = SiteName
         End If
         strXML = PayExp.OutPutCSVLantavia
         Try
             My.Computer.FileSystem.WriteAllText(Path & "Roster_CloudPayroll_PrideNex_And_Arrow_Comms_" & SaveFileSiteName & "_" & useSubmit.TimeSheetStartDate.ToString("yyyy_MM_dd") & ".txt", strXML, False, System.Text.Encoding.ASCII)
         Catch ex As Exception
+            outError = ex.Message
             MessageDialogs.MessageBoxCompat.ShowMessage(frmRef, "An error has occured:" & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            Return False
         End Try
 
         Return True
