@@ -303,8 +303,6 @@ Public Class clDB_MYOB_Advanced_CSV
 	End Sub
 
 	Public Function Initialise(ByRef Form As Form, Mappings As clGlobalSettings.MyobSettings, ByRef inoutPreviousPath As String, PeriodEndDate As Date) As Boolean Implements PayrollExporter.IAppInfo.Initialise
-		Dim fb As FolderBrowserDialog
-
 		parentForm = Form
 
 		OS.PeriodEndDate = PeriodEndDate
@@ -318,31 +316,32 @@ Public Class clDB_MYOB_Advanced_CSV
 			Return True
 		End If
 
-		fb = New FolderBrowserDialog()
+		Using fb As New FolderBrowserDialog()
 
-		fb.Description = "Select the location of the export files."
+			fb.Description = "Select the location of the export files."
 
-		' Setting SelectedPath may fail on an invalid stored path. That is ignored so the dialog
-		' still opens at its default location.
-		Try
-			fb.SelectedPath = inoutPreviousPath
+			' Setting SelectedPath may fail on an invalid stored path. That is ignored so the dialog
+			' still opens at its default location.
+			Try
+				fb.SelectedPath = inoutPreviousPath
 
-		Catch ex As Exception
+			Catch ex As Exception
 
-		End Try
+			End Try
 
-		' Any result other than OK ends initialisation with False, and Path keeps its previous
-		' value.
-		If fb.ShowDialog = DialogResult.OK Then
-		Else
-			Return False
-		End If
+			' Any result other than OK ends initialisation with False, and Path keeps its previous
+			' value.
+			If fb.ShowDialog = DialogResult.OK Then
+			Else
+				Return False
+			End If
 
-		' The chosen folder is passed back through the ByRef parameter so it can be offered again
-		' next time.
-		inoutPreviousPath = fb.SelectedPath
+			' The chosen folder is passed back through the ByRef parameter so it can be offered again
+			' next time.
+			inoutPreviousPath = fb.SelectedPath
 
-		Path = fb.SelectedPath
+			Path = fb.SelectedPath
+		End Using
 
 		Return True
 	End Function

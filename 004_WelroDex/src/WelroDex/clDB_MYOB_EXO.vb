@@ -105,7 +105,6 @@ Public Class clDB_MYOB_EXO
                                , ByVal PeriodEndDate As Date) As Boolean _
                                 Implements PayrollExporter.IAppInfo.Initialise
         ' ============================================================================================================================================
-        Dim fb_ As FolderBrowserDialog
 
         ' The form is kept so Finalise can show its error message over it. Until this runs the
         ' owner is Nothing.
@@ -124,22 +123,23 @@ Public Class clDB_MYOB_EXO
         End If
 
         ' ----- Using the FolderBrowserDialog-class.
-        fb_ = New FolderBrowserDialog
-        fb_.Description = "Select path to save file to"
-        ' An empty or invalid previous path must not stop the dialog from opening, so any error
-        ' from setting it is ignored.
-        Try
-            fb_.SelectedPath = inoutPreviousPath
-        Catch
-        End Try
-        If fb_.ShowDialog <> System.Windows.Forms.DialogResult.OK Then Return False
+        Using fb_ As New FolderBrowserDialog
+            fb_.Description = "Select path to save file to"
+            ' An empty or invalid previous path must not stop the dialog from opening, so any error
+            ' from setting it is ignored.
+            Try
+                fb_.SelectedPath = inoutPreviousPath
+            Catch
+            End Try
+            If fb_.ShowDialog <> System.Windows.Forms.DialogResult.OK Then Return False
 
-        ' The chosen folder goes back to the caller so the next run can reuse it without the
-        ' dialog.
-        inoutPreviousPath = fb_.SelectedPath
-        ' =================================================================
+            ' The chosen folder goes back to the caller so the next run can reuse it without the
+            ' dialog.
+            inoutPreviousPath = fb_.SelectedPath
+            ' =================================================================
 
-        Path = fb_.SelectedPath & "\"
+            Path = fb_.SelectedPath & "\"
+        End Using
         Return True
     End Function
 

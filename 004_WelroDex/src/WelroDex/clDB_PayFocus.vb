@@ -128,24 +128,25 @@ Public Class clDB_PayFocus
             Return True
         End If
 
-        Dim Chooser As New FolderBrowserDialog
-        Chooser.Description = StringTable.StringTable.GetMessageText(159810)
-        ' A path the dialog rejects is ignored, so the dialog opens at its default location
-        ' instead of failing.
-        Try
-            Chooser.SelectedPath = inoutPreviousPath
+        Using Chooser As New FolderBrowserDialog
+            Chooser.Description = StringTable.StringTable.GetMessageText(159810)
+            ' A path the dialog rejects is ignored, so the dialog opens at its default location
+            ' instead of failing.
+            Try
+                Chooser.SelectedPath = inoutPreviousPath
 
-        Catch ex As Exception
-        End Try
+            Catch ex As Exception
+            End Try
 
-        If Chooser.ShowDialog <> Windows.Forms.DialogResult.OK Then
-            Return False
-        Else
-            ' Written back so the next run can skip the dialog while the folder still exists.
-            inoutPreviousPath = Chooser.SelectedPath
-            PFDB.OutputFolder = Chooser.SelectedPath
-            Return True
-        End If
+            If Chooser.ShowDialog <> Windows.Forms.DialogResult.OK Then
+                Return False
+            Else
+                ' Written back so the next run can skip the dialog while the folder still exists.
+                inoutPreviousPath = Chooser.SelectedPath
+                PFDB.OutputFolder = Chooser.SelectedPath
+                Return True
+            End If
+        End Using
 
     End Function
     Public Function Begin_Transaction(ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Begin_Transaction
