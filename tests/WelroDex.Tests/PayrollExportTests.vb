@@ -69,11 +69,15 @@ Public Class PayrollExportTests
     ''' One store through the format's clDB_ class as PerformExport and PerformCentralExport run it:
     ''' the factory's class initialised on the folder, then ExportPayroll; its message comes back.
     ''' </summary>
-    Private Shared Function ExportStore(dir As String, myob As clGlobalSettings.MyobSettings, staff As Core.StaffList, submitted As clSubmitted, parallel As Boolean, fullSiteName As String) As String
+    Private Shared Function ExportStore(dir As String, myob As clGlobalSettings.MyobSettings, staff As Core.StaffList, submitted As clSubmitted, parallel As Boolean, fullSiteName As String,
+                                        Optional db As PayrollExporter.IAppInfo = Nothing, Optional siteName As String = "harbourcafe") As String
         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
-        Dim db = DirectCast(GetType(PayrollExporter).GetMethod("CreateDB", flags).Invoke(Nothing, {Nothing, _comodFiles.GarviDex.PayrollFormat}), PayrollExporter.IAppInfo)
-        Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
-        Return CStr(GetType(PayrollExporter).GetMethod("ExportPayroll", flags).Invoke(New PayrollExporter, New Object() {Nothing, db, parallel, _comodFiles.GarviDex, myob, staff, New Core.PayDetails, fullSiteName, "harbourcafe", "", "", Monday, submitted, "", "", "",
+        ' A central export initialises its one class once and hands it every store.
+        If db Is Nothing Then
+            db = DirectCast(GetType(PayrollExporter).GetMethod("CreateDB", flags).Invoke(Nothing, {Nothing, _comodFiles.GarviDex.PayrollFormat}), PayrollExporter.IAppInfo)
+            Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+        End If
+        Return CStr(GetType(PayrollExporter).GetMethod("ExportPayroll", flags).Invoke(New PayrollExporter, New Object() {Nothing, db, parallel, _comodFiles.GarviDex, myob, staff, New Core.PayDetails, fullSiteName, siteName, "", "", Monday, submitted, "", "", "",
             _comodMain.enumJobSplitType.NONE, False, True, False, False, False, "", True, False, True, False, New List(Of clGarviDexSettings.clDepartment), False, New clSiteSettings.clAllowances, dir}))
     End Function
 
@@ -429,6 +433,97 @@ Public Class PayrollExportTests
             Assert.Equal("", noMap)
             Assert.Equal("", needs)
         Next
+    End Sub
+
+    ''' <summary>
+    ''' MYOB Advanced CSV, a central export of two stores through one class: each store's sheet, named
+    ''' after its company file, holds that store's staff only, with the hours as a number.
+    ''' </summary>
+    <Fact>
+    Public Sub MyobAdvancedCsvSheetHoldsEachStoresOwnHours()
+        Dim dir = TempDir()
+        Try
+            Dim myob = Mapped("Ord", "ORD")
+            myob.CompanyFiles = New List(Of clGlobalSettings.MyobSettings.clCoFile) From {
+                New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "harbourcafe", .CompanyFile = "HC"},
+                New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "northcafe", .CompanyFile = "NC"}}
+            Dim db As PayrollExporter.IAppInfo = New clDB_MYOB_Advanced_CSV
+            Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+            For Each store In {New With {.Site = "harbourcafe", .Code = "100", .Minutes = 450}, New With {.Site = "northcafe", .Code = "200", .Minutes = 300}}
+                Dim staff As New Core.StaffList
+                staff.Items.Add(Person(store.Code, store.Code))
+                Dim sub1 = Submitted(dir, staff, 0, 0, store.Minutes)
+                _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.MYOB_ADVANCED_CSV
+                _comodFiles.GarviDex.CentralisedPayrollBureau = True
+                Assert.Equal("", ExportStore(dir, myob, staff, sub1, False, store.Site, db, store.Site))
+            Next
+
+            For Each sheet In {New With {.File = "HC", .Code = "100", .Hours = 7.5}, New With {.File = "NC", .Code = "200", .Hours = 5.0}}
+                Using grid As New C1.Win.C1FlexGrid.C1FlexGrid
+                    grid.LoadExcel(Path.Combine(dir, sheet.File & " Timesheets 2025-03-09.xls"))
+                    Assert.Equal(2, grid.Rows.Count)
+                    Assert.Equal({"Employee ID", "Employee Name", "Earning Type", "Hours"}, {CStr(grid(0, 0)), CStr(grid(0, 1)), CStr(grid(0, 2)), CStr(grid(0, 5))})
+                    Assert.Equal({sheet.Code, "Ann Lee", "ORD", sheet.Code}, {CStr(grid(1, 0)), CStr(grid(1, 1)), CStr(grid(1, 2)), CStr(grid(1, 7))})
+                    Assert.Equal(sheet.Hours, CDbl(grid(1, 5)))
+                End Using
+            Next
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Preceda: a column mapped to a "$" pay code is written under the code that follows the "$",
+    ''' with the store's hours in hundredths, after the period's header line.
+    ''' </summary>
+    <Fact>
+    Public Sub PrecedaFileHoldsTheHoursUnderTheDollarCode()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 450)
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PRECEDA
+            Dim myob = Mapped("Ord", "$12")
+            myob.CompanyFiles = New List(Of clGlobalSettings.MyobSettings.clCoFile) From {New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "harbourcafe", .CompanyFile = "HC", .JobNumber = "J1"}}
+            Dim db As PayrollExporter.IAppInfo = New clDB_Preceda
+            Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+
+            Assert.Equal("", ExportStore(dir, myob, staff, sub1, False, "Harbour Cafe", db))
+            db.Finalise(myob)
+
+            Assert.Equal({"H~""09/03/2025""~""  HC""~""W""~""09/03/202509/03/202509/03/2025""",
+                          vbTab & "~""000100""~""12750~""03/03/2025""~""03/03/2025""~~~J1~"},
+                         File.ReadAllLines(Path.Combine(dir, "Preceda")))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Norvotor, a PrideNex store: each mapped column's hours are one quoted line of the store's
+    ''' file, under the item type named before the "~" of the mapping.
+    ''' </summary>
+    <Fact>
+    Public Sub NorvotorFileHoldsOneLineForEachColumnsHours()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 450, 1, 1, 90)
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.NORVOTOR
+            Dim myob = Mapped("Ord", "Timesheet Column~ORD", "OT15", "Hours~OT15")
+            myob.CompanyFiles = New List(Of clGlobalSettings.MyobSettings.clCoFile) From {New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "WA_PrideNex", .CompanyFile = "PN"}}
+            Dim db As PayrollExporter.IAppInfo = New clDB_Norvotor
+            Assert.True(db.Initialise(Nothing, myob, dir & Path.DirectorySeparatorChar, Monday.AddDays(6)))
+
+            Assert.Equal("", ExportStore(dir, myob, staff, sub1, False, "PrideNex WA", db, "WA_PrideNex"))
+
+            Assert.Equal({"""100"",""TIMESHEET COLUMN"",""ORD"",""7.50"",", """100"",""HOURS"",""OT15"",""1.50"","},
+                         File.ReadAllLines(Path.Combine(dir, "Roster_CloudPayroll_PrideNex_And_Arrow_Comms_PN_2025_03_03.txt")))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
     End Sub
 
     ''' <summary>
