@@ -100,6 +100,7 @@ Public Class clDB_PAYPAC : Implements PayrollExporter.IAppInfo
             My.Computer.FileSystem.WriteAllText(ExportFileName, sTemp, False, System.Text.ASCIIEncoding.ASCII)
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(Me._Form, "Error attempting to create Paypac import file:" & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            outError = "Error attempting to create Paypac import file: " & ex.Message
             Return False
         End Try
 
