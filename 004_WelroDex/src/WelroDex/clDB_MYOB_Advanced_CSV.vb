@@ -382,10 +382,6 @@ Public Class clDB_MYOB_Advanced_CSV
 		Dim Idx As Integer
 		Dim Success As Boolean
 
-		Idx = OS.FindOrAddStaffEntry(StaffEnt.Code, StaffEnt.ExternalPayrollCode, FullName("", StaffEnt, False, False, False, True, False, False, False, False))
-
-		' Checked after the entry is found or added, so a staff member with a blank code may still
-		' leave an empty entry in the batch.
 		If StaffEnt.ExternalPayrollCode.Trim = "" Then
 			outError = "Unable to write data for " & FullName("", StaffEnt, True, False, False, True, False, False, False, False) & " since the External Payroll Code in the corresponding staff record is blank. Please enter the numeric EMPLOYEE ID as it appears in MYOB Advanced."
 			Return False
@@ -406,6 +402,7 @@ Public Class clDB_MYOB_Advanced_CSV
 			Return False
 		End If
 
+		Idx = OS.FindOrAddStaffEntry(StaffEnt.Code, StaffEnt.ExternalPayrollCode, FullName("", StaffEnt, False, False, False, True, False, False, False, False))
 		OS.StaffEntries(Idx).AddHours(PayrollCategory, timesheetDate, Job1, Hours)
 
 		Return True
