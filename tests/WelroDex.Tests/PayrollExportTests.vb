@@ -310,6 +310,33 @@ Public Class PayrollExportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Sympac with hours allocated to days: a negative adjustment that the first day's hours absorb
+    ''' is taken off that day only, and the submitted timesheet keeps its adjustment.
+    ''' </summary>
+    <Fact>
+    Public Sub SympacTakesANegativeAdjustmentOffOnlyOnceWhenHoursAreAllocatedToDays()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 480, 1, 0, 480)
+            sub1.Rows(0).Adjustments(0) = -2
+            Dim myob = Mapped("Ord", "ORD")
+            myob.AllocTSToDay = True
+            _comodFiles.GlobalSettings = New clGlobalSettings With {.MYOB = myob}
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.SYMPAC
+
+            Assert.Equal("", ExportStore(dir, myob, staff, sub1, False, "Harbour Cafe"))
+
+            Assert.Equal({"Employee_or_Position_ID,Organisation_Unit_Code,Calculation_Start_Date,Calculation_End_Date,Calculation_Amount", "E100,ORD,2025-03-03,6.00", "E100,ORD,2025-03-04,8.00"},
+                         File.ReadAllLines(Directory.GetFiles(dir).Single))
+            Assert.Equal(-2.0F, sub1.Rows(0).Adjustments(0))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
     ''' <summary>A member whose termination date lies after the period keeps the wage rate the export pays.</summary>
     <Fact>
     Public Sub StaffLeavingAfterThePeriodKeepTheirWageRate()
