@@ -65,6 +65,13 @@ Public Class PayrollExportTests
         Return CBool(helpers.GetMethod("RunPayrollExport").Invoke(Nothing, New Object() {Nothing, False, settings, myob, Monday, submitted, Nothing, New Core.PayDetails, False, ""}))
     End Function
 
+    ''' <summary>The format's clDB_ class from the factory, initialised on the folder, as PerformCentralExport makes it once for all its stores.</summary>
+    Private Shared Function StoreExporter(dir As String, myob As clGlobalSettings.MyobSettings) As PayrollExporter.IAppInfo
+        Dim db = DirectCast(GetType(PayrollExporter).GetMethod("CreateDB", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {Nothing, _comodFiles.GarviDex.PayrollFormat}), PayrollExporter.IAppInfo)
+        Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+        Return db
+    End Function
+
     ''' <summary>
     ''' One store through the format's clDB_ class as PerformExport and PerformCentralExport run it:
     ''' the factory's class initialised on the folder, then ExportPayroll; its message comes back.
@@ -73,10 +80,7 @@ Public Class PayrollExportTests
                                         Optional db As PayrollExporter.IAppInfo = Nothing, Optional siteName As String = "harbourcafe") As String
         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
         ' A central export initialises its one class once and hands it every store.
-        If db Is Nothing Then
-            db = DirectCast(GetType(PayrollExporter).GetMethod("CreateDB", flags).Invoke(Nothing, {Nothing, _comodFiles.GarviDex.PayrollFormat}), PayrollExporter.IAppInfo)
-            Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
-        End If
+        If db Is Nothing Then db = StoreExporter(dir, myob)
         Return CStr(GetType(PayrollExporter).GetMethod("ExportPayroll", flags).Invoke(New PayrollExporter, New Object() {Nothing, db, parallel, _comodFiles.GarviDex, myob, staff, New Core.PayDetails, fullSiteName, siteName, "", "", Monday, submitted, "", "", "",
             _comodMain.enumJobSplitType.NONE, False, True, False, False, False, "", True, False, True, False, New List(Of clGarviDexSettings.clDepartment), False, New clSiteSettings.clAllowances, dir}))
     End Function
@@ -332,6 +336,38 @@ Public Class PayrollExportTests
             Assert.Equal({"Employee_or_Position_ID,Organisation_Unit_Code,Calculation_Start_Date,Calculation_End_Date,Calculation_Amount", "E100,ORD,2025-03-03,6.00", "E100,ORD,2025-03-04,8.00"},
                          File.ReadAllLines(Directory.GetFiles(dir).Single))
             Assert.Equal(-2.0F, sub1.Rows(0).Adjustments(0))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sapphire One in a central export: one exporter writes each store's file in turn, and the
+    ''' second store's file holds that store's hours only, as when it is exported on its own.
+    ''' </summary>
+    <Fact>
+    Public Sub SapphireOneWritesEachStoresFileWithThatStoresHoursOnly()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim first = Submitted(dir, staff, 0, 0, 480)
+            Dim second = Submitted(dir, staff, 1, 1, 90)
+            Dim myob = Mapped("Ord", "ORD", "OT15", "OT15")
+            myob.CompanyFiles = New List(Of clGlobalSettings.MyobSettings.clCoFile) From {New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "harbourcafe", .CompanyFile = dir}}
+            _comodFiles.GarviDex.CentralisedPayrollBureau = True
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.SAPPHIRE_ONE
+            Dim secondFile = Path.Combine(dir, "North_For_20250303.xml")
+            Assert.Equal("", ExportStore(dir, myob, staff, second, False, "North"))
+            Dim alone = File.ReadAllText(secondFile)
+            File.Delete(secondFile)
+
+            Dim db = StoreExporter(dir, myob)
+            Assert.Equal("", ExportStore(dir, myob, staff, first, False, "South", db))
+            Assert.Equal("", ExportStore(dir, myob, staff, second, False, "North", db))
+
+            Assert.Contains("OT15", alone)
+            Assert.Equal(alone, File.ReadAllText(secondFile))
         Finally
             Directory.Delete(dir, True)
         End Try
