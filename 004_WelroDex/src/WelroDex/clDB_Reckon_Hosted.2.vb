@@ -327,17 +327,12 @@ Namespace WelroDex
                         ' If hours exist, insert daily record
                         Dim DayHours As Single = _employeeLines(e).Map(d).Hours(i)
                         ' Splits decimal hours into whole hours, minutes and seconds. For example,
-                        ' 7.75 gives 7 h 45 m 0 s and 0.5 gives 0 h 30 m 0 s. Seconds are rounded
-                        ' only after the minutes are truncated.
-                        Dim DayHours_Hours As Single = Math.Truncate(DayHours)
-                        Dim DayHours_Minutes As Single = 0
-                        Dim DayHours_Seconds As Single = 0
-
-                        DayHours_Minutes = DayHours * 60
-                        DayHours_Minutes = DayHours_Minutes - Math.Truncate(DayHours) * 60
-                        DayHours_Seconds = ((DayHours_Minutes - Math.Truncate(DayHours_Minutes)) * 60)
-                        DayHours_Minutes = Math.Truncate(DayHours_Minutes)
-                        DayHours_Seconds = Math.Round(DayHours_Seconds, 0, MidpointRounding.AwayFromZero)
+                        ' 7.75 gives 7 h 45 m 0 s and 0.5 gives 0 h 30 m 0 s. The hours are rounded
+                        ' to whole seconds first, so 8.3333 gives 8 h 20 m 0 s, not 8 h 19 m 60 s.
+                        Dim DayHours_TotalSeconds As Long = CLng(Math.Round(CDbl(DayHours) * 3600, 0, MidpointRounding.AwayFromZero))
+                        Dim DayHours_Hours As Single = DayHours_TotalSeconds \ 3600
+                        Dim DayHours_Minutes As Single = (DayHours_TotalSeconds Mod 3600) \ 60
+                        Dim DayHours_Seconds As Single = DayHours_TotalSeconds Mod 60
 
                         ' Zero or negative hours give no positive part, so those days produce no
                         ' entry and use no iCount number.
