@@ -69,8 +69,14 @@ Partial Public Class frmImportAccruals
             ' The session is always ended and the connection closed, even when the request fails.
             ' In that case the response set stays Nothing and the method exits below.
             If sessionManager IsNot Nothing Then
-                sessionManager.EndSession()
-                sessionManager.CloseConnection()
+                Try
+                    sessionManager.EndSession()
+                Catch
+                End Try
+                Try
+                    sessionManager.CloseConnection()
+                Catch
+                End Try
             End If
         End Try
 

@@ -51,8 +51,14 @@ Partial Public Class frmImportStaff_API
                 ' The session is ended and the connection closed on both success and failure, so
                 ' QuickBooks is not left with the file held open.
                 If Not lsQBSessionManager Is Nothing Then
-                    lsQBSessionManager.EndSession()
-                    lsQBSessionManager.CloseConnection()
+                    Try
+                        lsQBSessionManager.EndSession()
+                    Catch
+                    End Try
+                    Try
+                        lsQBSessionManager.CloseConnection()
+                    Catch
+                    End Try
                 End If
             End Try
 

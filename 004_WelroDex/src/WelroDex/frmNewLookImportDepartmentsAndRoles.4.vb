@@ -53,8 +53,14 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                 ' The session is ended and the connection closed before the response is parsed,
                 ' whether the request succeeded or not.
                 If Not (qbSessionManager Is Nothing) Then
-                    qbSessionManager.EndSession()
-                    qbSessionManager.CloseConnection()
+                    Try
+                        qbSessionManager.EndSession()
+                    Catch
+                    End Try
+                    Try
+                        qbSessionManager.CloseConnection()
+                    Catch
+                    End Try
                 End If
             End Try
 
