@@ -473,11 +473,13 @@ Public Class clDB_Rockfast
         Dim idx As Integer
         Dim StaffName As String = ""
 
-        If StaffEnt Is Nothing Then GoTo BlankName
+        If StaffEnt Is Nothing Then
+            outError = "No staff member was supplied for this timesheet, so it cannot be exported to RockFast."
+            Return False
+        End If
 
         StaffName = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName("", StaffEnt, False, False, False, True, False, False, False, False)
 
-BlankName:
         ' Non-payroll staff are skipped but still count as success, so the export goes on.
         If StaffEnt.IsNonPayroll = True Then GoTo Ignore
 
