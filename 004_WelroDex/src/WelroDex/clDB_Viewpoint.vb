@@ -351,7 +351,6 @@ Namespace WelroDex
                                         ' Staff members who produced no rows add nothing to the
                                         ' file, not even a blank line.
                                         If extra_dataStart <> "" Then
-                                            If strFile <> "" Then strFile &= vbCrLf
                                             strFile &= extra_dataStart
                                         End If
                                     End If
