@@ -712,4 +712,29 @@ Public Class PayrollExportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The Employment Innovations file as ExportHelpers.ExportEmploymentInnovations writes it: each
+    ''' day's worked column is a line with its hours and the day's first start and last end time; a
+    ''' column mapped to NONE leaves the times blank (the hourly wage is not checked here).
+    ''' </summary>
+    <Fact>
+    Public Sub EmploymentInnovationsCsvHoldsEachDaysHoursAndTimes()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 450, 2, 0, 480, 4, 1, 60)
+            Dim myob = Mapped("Ord", "ORD", "OT15", "NONE")
+            myob.CompanyFiles = New List(Of clGlobalSettings.MyobSettings.clCoFile) From {New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "Harbour Cafe", .CompanyFile = "HC01"}}
+
+            Assert.True(New clExportEmploymentInnovations().WriteFile(Nothing, False, myob, WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(staff), dir, Monday, sub1, _comodFiles.Depts, "", "Harbour Cafe", "", False, New Core.CustomisedAward))
+
+            ' After the header: code, employee, company file, job, leave, hours, hourly wage, start, end, date.
+            Dim lines = File.ReadAllLines(Path.Combine(dir, "EmploymentInnovations_09-03-2025.csv")).Skip(1).Select(Function(l) l.Split(","c)).ToArray
+            Assert.Equal({"ORD|E100|HC01|||7.5|8:00|16:00", "ORD|E100|HC01|||8|8:00|16:00", "NONE|E100|HC01|||1||"}, lines.Select(Function(f) String.Join("|", f.Take(6).Concat(f.Skip(7).Take(2)))).ToArray)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class
