@@ -452,7 +452,7 @@ Public Class clExportPAYPAC
 
                     If SplitByDepartment = True Then
                         If SiteDepts.Items.ContainsKey(UseDeptName) Then
-                            Print_MYOBJob = SiteDepts.Items(UseDeptName).MYOBJob
+                            Print_MYOBJob = If(RunningParallel, SiteDepts.Items(UseDeptName).ParallelJobCode, SiteDepts.Items(UseDeptName).MYOBJob)
                         End If
                     End If
 

@@ -701,7 +701,7 @@ Public Class clExportTABS
                     ' Count is shared ByRef, so line numbers continue across all batches and
                     ' departments.
                     s2 = s2 & WriteXMLDataAPI2(PayrollSiteCode, TABSBatch(i).SiteCode, StartDate, SiteGarviDex, BatchDepts, SitePayDetails, SiteMappings, payUse, siteCustomisedAward, Entity,
-                        TABSBatch(i).SiteStaffList, BatchDepts.Items(DeptName).MYOBJob, DoingParallelPayruns, TABSBatch(i).useSubmit, Count, IncludeEmployeeCodes, DeptName, MainSiteName,
+                        TABSBatch(i).SiteStaffList, If(DoingParallelPayruns, BatchDepts.Items(DeptName).ParallelJobCode, BatchDepts.Items(DeptName).MYOBJob), DoingParallelPayruns, TABSBatch(i).useSubmit, Count, IncludeEmployeeCodes, DeptName, MainSiteName,
                         AssignHrsToMainDept, TABSBatch(i).MultipleMaps, True, MultiSitesToSameTABSEntity, AllowRatesRegardlessOfAccess)
                 Next
             Else
@@ -928,10 +928,10 @@ Public Class clExportTABS
                                                 ' When the job code contains this marker text, only
                                                 ' the part after the first tab is written. Such a
                                                 ' code must therefore contain a tab.
-                                                If SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob.Contains(Txt.GetMessageText(12144)) Then
-                                                    s2 = s2 & Txt.GetMessageText(182592) & SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob.Split(ControlChars.Tab)(1) & Txt.GetMessageText(182624)
+                                                If If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob).Contains(Txt.GetMessageText(12144)) Then
+                                                    s2 = s2 & Txt.GetMessageText(182592) & If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob).Split(ControlChars.Tab)(1) & Txt.GetMessageText(182624)
                                                 Else
-                                                    s2 = s2 & Txt.GetMessageText(182592) & SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob & Txt.GetMessageText(182624)
+                                                    s2 = s2 & Txt.GetMessageText(182592) & If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob) & Txt.GetMessageText(182624)
                                                 End If
                                             Else
                                                 s2 = s2 & Txt.GetMessageText(182592) & TABSLocationID & Txt.GetMessageText(182624)
@@ -944,7 +944,7 @@ Public Class clExportTABS
                                             End If
                                         ElseIf SiteGarviDex.ShowDepartmentsSeparatelyOnTimesheet AndAlso SiteDepts.Use Then
                                             If SiteDepts.Items.ContainsKey(DepartmentList(DeptListIdx)) Then
-                                                s2 = s2 & Txt.GetMessageText(182592) & SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob & Txt.GetMessageText(182624)
+                                                s2 = s2 & Txt.GetMessageText(182592) & If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob) & Txt.GetMessageText(182624)
                                             Else
                                                 s2 = s2 & Txt.GetMessageText(182592) & TABSLocationID & Txt.GetMessageText(182624)
                                             End If
