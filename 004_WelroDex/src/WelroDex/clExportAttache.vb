@@ -460,7 +460,8 @@ Public Class clExportAttache
                                         End If
                                         If payGroup.Columns(groupColIndex).IsLeave Then
                                             'leave is written with its dates
-                                            fileText &= FormatLeaveRows(useSubmit.Rows(rowIndex), EndDate, colNo, IsWeekly, stfUse(staffIndex).ExternalPayrollCode.Trim(), payGroup.Columns(groupColIndex).UseAltRate OrElse fixedRate <> -1, rateText, payCode, minutes, LocationCode) & StringTable.StringTable.GetMessageText(4824)
+                                            Dim leaveRows As String = FormatLeaveRows(useSubmit.Rows(rowIndex), EndDate, colNo, IsWeekly, stfUse(staffIndex).ExternalPayrollCode.Trim(), payGroup.Columns(groupColIndex).UseAltRate OrElse fixedRate <> -1, rateText, payCode, minutes, LocationCode)
+                                            If leaveRows <> "" Then fileText &= leaveRows & StringTable.StringTable.GetMessageText(4824)
                                         Else
                                             Dim payType As String = CStr(IIf(payGroup.Columns(groupColIndex).UseAltRate OrElse fixedRate <> -1, StringTable.StringTable.GetMessageText(135802), StringTable.StringTable.GetMessageText(12132)))
                                             ' Both prefix tests run in turn on the code. After the
@@ -603,7 +604,8 @@ Public Class clExportAttache
                                         End If
                                         If SitePayGroup.Columns(groupColIndex).IsLeave Then
                                             'leave is written with its dates
-                                            fileText &= FormatLeaveRows(useSubmit.Rows(rowIndex), EndDate, colNo, IsWeekly, stfUse.Items(staffIndex).ExternalPayrollCode.Trim(), SitePayGroup.Columns(groupColIndex).UseAltRate OrElse fixedRate <> -1, rateText, payCode, minutes, LocationCode) & StringTable.StringTable.GetMessageText(4824)
+                                            Dim leaveRows As String = FormatLeaveRows(useSubmit.Rows(rowIndex), EndDate, colNo, IsWeekly, stfUse.Items(staffIndex).ExternalPayrollCode.Trim(), SitePayGroup.Columns(groupColIndex).UseAltRate OrElse fixedRate <> -1, rateText, payCode, minutes, LocationCode)
+                                            If leaveRows <> "" Then fileText &= leaveRows & StringTable.StringTable.GetMessageText(4824)
                                         Else
                                             Dim payType As String = If(SitePayGroup.Columns(groupColIndex).UseAltRate OrElse fixedRate <> -1, StringTable.StringTable.GetMessageText(135802), StringTable.StringTable.GetMessageText(12132))
                                             If payCode.StartsWith(StringTable.StringTable.GetMessageText(133054)) Then
