@@ -91,9 +91,7 @@ Public Class PayrollExportTests
     ''' worked on the first day) the site's state loaded and ExportPayroll run; the messages come back.
     ''' </summary>
     Private Shared Function ExportRun(dir As String, format As modEnums.enmPayrollFormat, myob As clGlobalSettings.MyobSettings, ParamArray stores As Object()()) As String()
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
-        Dim db = DirectCast(GetType(PayrollExporter).GetMethod("CreateDB", flags).Invoke(Nothing, {Nothing, format}), PayrollExporter.IAppInfo)
-        Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+        Dim db As PayrollExporter.IAppInfo = Nothing
         Dim messages As New List(Of String)
         For Each store In stores
             Dim staff As New Core.StaffList
@@ -101,8 +99,8 @@ Public Class PayrollExportTests
             Dim sheet = Submitted(dir, staff, 0, 0, CInt(store(3)))
             _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = "otherstore", .FullSiteName = "Other Store"})
             _comodFiles.GarviDex.PayrollFormat = format
-            messages.Add(CStr(GetType(PayrollExporter).GetMethod("ExportPayroll", flags).Invoke(New PayrollExporter, New Object() {Nothing, db, False, _comodFiles.GarviDex, myob, staff, New Core.PayDetails, CStr(store(1)), CStr(store(0)), "", "", Monday, sheet, "", "", "",
-                _comodMain.enumJobSplitType.NONE, False, True, False, False, False, "", True, False, True, False, New List(Of clGarviDexSettings.clDepartment), False, New clSiteSettings.clAllowances, dir})))
+            If db Is Nothing Then db = StoreExporter(dir, myob)
+            messages.Add(ExportStore(dir, myob, staff, sheet, False, CStr(store(1)), db, CStr(store(0))))
         Next
         Return messages.ToArray
     End Function
