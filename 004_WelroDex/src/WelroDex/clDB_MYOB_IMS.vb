@@ -259,9 +259,9 @@ Implements PayrollExporter.IAppInfo
                 ByVal useSubmit As clSubmitted, ByVal Success As Boolean, ByVal ComparisonOnly As Boolean, ByVal Departments As clDepartments, ByVal Allowances As APIDictionaryList(Of String, Allowance), ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Finish_Current_Store
         Try
             Dim FileName As String
-            ' The file is named after the start date plus 13 days for fortnightly timesheets or 7
+            ' The file is named after the start date plus 13 days for fortnightly timesheets or 6
             ' days otherwise, formatted MM-dd-yy. An existing file with that name is overwritten.
-            FileName = FullSiteName & "." & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 7)), "MM-dd-yy") & ".csv"
+            FileName = FullSiteName & "." & Format(useSubmit.TimeSheetStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)), "MM-dd-yy") & ".csv"
             ' With ASCII encoding, any character outside ASCII in names, categories or jobs is
             ' written as "?".
             My.Computer.FileSystem.WriteAllText(Me._batch.BatchPath & "\" & FileName, Me._batch.BuildFileContent(), False, System.Text.Encoding.ASCII)
