@@ -162,6 +162,7 @@ Public Class clDB_Landmark
         Dim FixedRate As Single
         Dim Results As String
         Dim ColumnWage As Object
+        Dim RoleLines As String
 
         Results = ""
         CustAward = UseCustomisedAwardFromTimesheetOrServer(useSubmit, CustomisedAwardBatches.Items(BatchName).CustomisedAward)
@@ -226,9 +227,10 @@ Public Class clDB_Landmark
                     ' Role columns are split by day through GetRoleLines, and other columns export
                     ' total minutes on a single line.
                     If useSubmit.Columns(ColIdx).AssignAsRole Then
-                        If Results <> "" Then Results &= StringTable.StringTable.GetMessageText(4824)
+                        RoleLines = GetRoleLines(StartDate, useSubmit.Rows(StaffIndex), useSubmit.Columns(ColIdx).Name, sName(StaffListIndex).ExternalPayrollCode, p.Columns(ColIdx1).PayrollCode, intPayRunNumber, LineNumber)
+                        If Results <> "" AndAlso RoleLines <> "" Then Results &= StringTable.StringTable.GetMessageText(4824)
 
-                        Results &= GetRoleLines(StartDate, useSubmit.Rows(StaffIndex), useSubmit.Columns(ColIdx).Name, sName(StaffListIndex).ExternalPayrollCode, p.Columns(ColIdx1).PayrollCode, intPayRunNumber, LineNumber)
+                        Results &= RoleLines
                     Else
                         If Results <> "" Then Results &= StringTable.StringTable.GetMessageText(4824)
 
