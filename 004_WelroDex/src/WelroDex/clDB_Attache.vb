@@ -376,7 +376,7 @@ Namespace WelroDex
 
         ''' <summary>
         ''' Builds the payroll lines for one leave column of one row. Returns an empty string when
-        ''' no day from 0 to 13 has minutes.
+        ''' no day of the period (0 to 6 weekly, 0 to 13 fortnightly) has minutes.
         ''' </summary>
         Private Function WriteP1Data(ByVal T1Row As clSubmitted.clRow, _
                                      ByVal StartDt As Date, _
@@ -435,9 +435,9 @@ Namespace WelroDex
                         strDateTo & StringTable.StringTable.GetMessageText(136392)
             Else
                 ' This writes one line for each day with minutes, using the same date as both from
-                ' and to. It always reads days 0 to 13, so every row must hold at least 14 days.
+                ' and to. It reads the same days as the scan above, so a weekly period ends at day 6.
                 ' Hours here come from each day's own minutes, not from the Minutes argument.
-                For DayNumber As Integer = 0 To 13
+                For DayNumber As Integer = 0 To intLmit
                     Dim intDayMinutes As Integer = CInt(T1Row.Days(DayNumber).GetSplitColumnMinutes(CrncColIdx, ""))
                     If intDayMinutes > 0 Then
                         Dim strDate As String = Format(StartDt.AddDays(DayNumber), StringTable.StringTable.GetMessageText(131112))
