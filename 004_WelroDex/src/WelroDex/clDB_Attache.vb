@@ -294,7 +294,8 @@ Namespace WelroDex
                                                     ' lines. Other columns get one undated line holding
                                                     ' the whole total.
                                                     If payUse.Columns(idxCOL).IsLeave = True Then
-                                                        strData &= WriteP1Data(useSubmit.Rows(rowCur), dtStartDate, colNum, mblnUsingWeek2, useSubmit.Staff(intStaffIdx).ExternalPayrollCode.Trim, payUse.Columns(idxCOL).UseAltRate OrElse fxRate <> -1, strRateOut, strMappingCode, mnsUse, strJobNum) & vbNewLine
+                                                        Dim strLeaveLines As String = WriteP1Data(useSubmit.Rows(rowCur), dtStartDate, colNum, mblnUsingWeek2, useSubmit.Staff(intStaffIdx).ExternalPayrollCode.Trim, payUse.Columns(idxCOL).UseAltRate OrElse fxRate <> -1, strRateOut, strMappingCode, mnsUse, strJobNum)
+                                                        If strLeaveLines <> "" Then strData &= strLeaveLines & vbNewLine
                                                     Else
                                                         Dim streaType As String = IIf(payUse.Columns(idxCOL).UseAltRate OrElse fxRate <> -1, StringTable.StringTable.GetMessageText(135802), StringTable.StringTable.GetMessageText(12132))
 
