@@ -340,6 +340,36 @@ Public Class PayrollExportTests
     End Sub
 
     ''' <summary>
+    ''' Attache: a leave column whose minutes are all an adjustment has no day to date a line by, and
+    ''' adds no empty line to the file ahead of the worked hours' line.
+    ''' </summary>
+    <Fact>
+    Public Sub AttacheLeaveOfAdjustmentsOnlyAddsNoEmptyLine()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 1, 90)
+            sub1.Rows(0).Adjustments(0) = 2
+            Dim pg = _comodFiles.Groups.GetPayGroupAt(Monday)
+            pg.Columns(pg.IndexOfColumn("Ord")).IsLeave = True
+            _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE
+            ' Exported by pay group batch, the site's own (the default batch).
+            _comodFiles.GarviDex.UsePayGroupBatches = True
+            _comodFiles.GarviDex.MYOBByBatch = True
+            _comodFiles.GarviDex.Sites(0).PayGroupBatch = ""
+
+            Assert.Equal("", ExportStore(dir, Mapped("Ord", "ANNUAL", "OT15", "OVERTIME"), staff, sub1, False, "Harbour Cafe"))
+
+            Dim lines = File.ReadAllLines(Directory.GetFiles(dir, "*empire.csv").Single)
+            Assert.Equal(1, lines.Length)
+            Assert.StartsWith("JOB" & vbTab & vbTab & "E100", lines(0))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Sapphire One in a central export: one exporter writes each store's file in turn, and the
     ''' second store's file holds that store's hours only, as when it is exported on its own.
     ''' </summary>
