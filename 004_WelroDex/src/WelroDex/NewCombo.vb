@@ -72,8 +72,6 @@ Public Class NewCombo
         AppSettings.ControlHelpers.EnsureMontserratFont(lsFont)
         MyBase.Cursor = AppSettings.ControlHelpers.GetHandCursor()
 
-        popupDropDown = New frmNewComboPopup(Me)
-
     End Sub
 
     ''' <summary>
@@ -683,10 +681,7 @@ Public Class NewCombo
         End If
 
         If showPopup Then
-            ' A new popup form is constructed on every open and released after it closes. The one
-            ' made in the constructor is replaced here.
-            If popupDropDown IsNot Nothing Then popupDropDown.Dispose()
-            popupDropDown = Nothing
+            ' A new popup form is constructed on every open and released after it closes.
             popupDropDown = New frmNewComboPopup(Me)
 
             ' Only an OK result is applied. Checkbox mode takes the returned text through the Text
