@@ -254,18 +254,15 @@ Public Class NewTextBox
             Dim tmpCurrent As String
             tmpCurrent = _HintText
             ' Whitespace-only hints are stored as "", which turns the hint off.
-            If value IsNot Nothing AndAlso Not value.Trim = Nothing Then
-                If Not value = Nothing AndAlso (Me.C1TextBox1.Text = "" OrElse Me.C1TextBox1.Text = tmpCurrent) Then
-                    Me.C1TextBox1.ForeColor = Color.FromArgb(255, 127, 127, 127)
-                End If
-            Else
+            If value Is Nothing OrElse value.Trim = Nothing Then
                 value = ""
             End If
             _HintText = value
             ' Existing user text is kept; the box is replaced only when empty or still showing the
             ' old hint. For example, changing the hint from "Name" to "Surname" while the box
-            ' shows "Name" makes it show "Surname".
+            ' shows "Name" makes it show "Surname". A hint put in the box is shown in grey.
             If Me.C1TextBox1.Text = "" OrElse Me.C1TextBox1.Text = tmpCurrent Then
+                If value <> "" Then Me.C1TextBox1.ForeColor = Color.FromArgb(255, 127, 127, 127)
                 Me.C1TextBox1.Text = value
             End If
         End Set
