@@ -133,28 +133,14 @@ Namespace WelroDex
 #End Region
 
 #Region "Functions"
-    Private Function AutoFontSize(g As Graphics, radius As Integer, sf As StringFormat) As Font
+    Private Function AutoFontSize(g As Graphics, radius As Integer) As Font
         Dim tempSize As Single = 1.5
         ' Only the family and style of the control font are used; its size is replaced by the
         ' fitted size.
         Dim newFont As New Font(fntFont.FontFamily, tempSize, fntFont.Style)
         Dim s As SizeF
 
-        'Measures the String to match the given Radius
-        s = g.MeasureString(intCount, newFont, radius, sf)
-        ' Only the width pass below decides the returned font.
-        Do Until s.Height >= radius - 1
-            'Increase the Text until it == at least the Radius - 1
-            newFont.Dispose()
-            newFont = New Font(fntFont.FontFamily, tempSize, fntFont.Style)
-            tempSize = tempSize + 0.5
-            s = g.MeasureString(intCount, newFont, radius, sf)
-        Loop
-
-        'reset tempsize and measure the width
-        tempSize = 1.5
-        newFont.Dispose()
-        newFont = New Font(fntFont.FontFamily, tempSize, fntFont.Style)
+        'Measure the width
         s = g.MeasureString(intCount, newFont, New Size(radius, radius))
         ' Grows the font in 0.5 point steps from 1.5 until the unwrapped number spans the radius
         ' less one pixel, so longer counts get smaller text. A radius of 1 or less returns the 1.5
@@ -216,7 +202,7 @@ Namespace WelroDex
             st.Alignment = StringAlignment.Center
 
             'Draw the icon
-            Using countFont As Font = AutoFontSize(g, radius, st), foreBrush As New SolidBrush(colFore)
+            Using countFont As Font = AutoFontSize(g, radius), foreBrush As New SolidBrush(colFore)
                 g.DrawString(intCount, countFont, foreBrush, CircleRect, st)
             End Using
             End Using
