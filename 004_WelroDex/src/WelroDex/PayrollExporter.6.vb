@@ -163,8 +163,6 @@ Partial Public Class PayrollExporter
 
                             If dblLeftMinutes = 0 Then Exit For
                         Next
-
-                        If dblLeftMinutes = 0 Then Continue For
                     End If
                 Next
             Next
