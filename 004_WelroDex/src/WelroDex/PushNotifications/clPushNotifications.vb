@@ -217,7 +217,6 @@ Namespace WelroDex.PushNotifications
                 request.ContentLength = encodedData.Length
                 Using PostStream As IO.Stream = request.GetRequestStream()
                     PostStream.Write(encodedData, 0, encodedData.Length)
-                    PostStream.Close()
                 End Using
                 Dim response As HttpWebResponse = request.GetResponse
                 Console.WriteLine(response.StatusDescription)
