@@ -120,19 +120,10 @@ Namespace WelroDex.PushNotifications
                         ' Only a token the service reports as unregistered is handed back for removal;
                         ' other failures (network, server, quota) keep the token.
                         If sendResponseText.Contains("UNREGISTERED") Then
-                            If (failedDeviceList Is Nothing) Then
-                                failedDeviceList = New List(Of String)
-                            End If
-
-                            If Not failedDeviceList.Contains(item.message.token) Then
-                                failedDeviceList.Add(item.message.token)
-                            End If
+                            AddFailedDevice(failedDeviceList, item.message.token)
                         End If
 
-                        If (Not outError = "") Then
-                            outError += vbCrLf
-                        End If
-                        outError += $"Push Notification failed for {item.message.token}: {sendError}"
+                        AppendFailure(outError, $"Push Notification failed for {item.message.token}: {sendError}")
 
                         Continue For
                     End If
@@ -151,17 +142,8 @@ Namespace WelroDex.PushNotifications
                                     ' token should be removed. It is recorded once, and each
                                     ' failure adds its own line to outError, separated by CRLF.
                                     If dict_Data("command").ToString() = "DELETE" Then
-                                        If (failedDeviceList Is Nothing) Then
-                                            failedDeviceList = New List(Of String)
-                                        End If
-
-                                        If Not failedDeviceList.Contains(item.message.token) Then
-                                            failedDeviceList.Add(item.message.token)
-
-                                            If (Not outError = "") Then
-                                                outError += vbCrLf
-                                            End If
-                                            outError += $"Push Notification failed for {item.message.token}"
+                                        If AddFailedDevice(failedDeviceList, item.message.token) Then
+                                            AppendFailure(outError, $"Push Notification failed for {item.message.token}")
                                         End If
                                     End If
                                 End If
@@ -182,6 +164,33 @@ Namespace WelroDex.PushNotifications
             SendPushNotifications = True
 
         End Function
+
+        ''' <summary>
+        ''' Adds the token to failedDeviceList, creating the list first if needed. Returns False when
+        ''' the token was already listed.
+        ''' </summary>
+        Private Function AddFailedDevice(ByRef failedDeviceList As List(Of String), token As String) As Boolean
+            If (failedDeviceList Is Nothing) Then
+                failedDeviceList = New List(Of String)
+            End If
+
+            If failedDeviceList.Contains(token) Then
+                Return False
+            End If
+
+            failedDeviceList.Add(token)
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Adds the message to outError as a line of its own, separated by CRLF.
+        ''' </summary>
+        Private Sub AppendFailure(ByRef outError As String, message As String)
+            If (Not outError = "") Then
+                outError += vbCrLf
+            End If
+            outError += message
+        End Sub
 
         Private Function GetGoogleAccessToken(ByRef outError As String) As String
             Dim accessToken As String = ""
