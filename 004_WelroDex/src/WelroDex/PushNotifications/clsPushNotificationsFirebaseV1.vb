@@ -450,12 +450,13 @@ Namespace WelroDex.PushNotifications
                         ' reads must not be reordered.
                         param.Modulus = ReadByteArrayFromPrivateKey(binr, "modulus")
                         param.Exponent = ReadByteArrayFromPrivateKey(binr, "publicExponent")
+                        Dim halfLength As Integer = (param.Modulus.Length + 1) \ 2
                         param.D = PadToLength(ReadByteArrayFromPrivateKey(binr, "privateExponent"), param.Modulus.Length)
-                        param.P = PadToLength(ReadByteArrayFromPrivateKey(binr, "prime1"), (param.Modulus.Length + 1) \ 2)
-                        param.Q = PadToLength(ReadByteArrayFromPrivateKey(binr, "prime2"), (param.Modulus.Length + 1) \ 2)
-                        param.DP = PadToLength(ReadByteArrayFromPrivateKey(binr, "exponent1"), (param.Modulus.Length + 1) \ 2)
-                        param.DQ = PadToLength(ReadByteArrayFromPrivateKey(binr, "exponent2"), (param.Modulus.Length + 1) \ 2)
-                        param.InverseQ = PadToLength(ReadByteArrayFromPrivateKey(binr, "coefficient"), (param.Modulus.Length + 1) \ 2)
+                        param.P = PadToLength(ReadByteArrayFromPrivateKey(binr, "prime1"), halfLength)
+                        param.Q = PadToLength(ReadByteArrayFromPrivateKey(binr, "prime2"), halfLength)
+                        param.DP = PadToLength(ReadByteArrayFromPrivateKey(binr, "exponent1"), halfLength)
+                        param.DQ = PadToLength(ReadByteArrayFromPrivateKey(binr, "exponent2"), halfLength)
+                        param.InverseQ = PadToLength(ReadByteArrayFromPrivateKey(binr, "coefficient"), halfLength)
 
                     End Using
 
