@@ -96,8 +96,10 @@ Partial Public Class RosterStripAPIv2_0
 
         Dim mnuRightClickItems As New List(Of ToolStripItem)
 
-        ' Clear first so a rebuild does not append a second set of entries.
+        ' Clear first so a rebuild does not append a second set of entries, and count the entries
+        ' before the roles again from zero.
         mnuRightClick.Items.Clear()
+        FIRST_ROLE_MENU_INDEX = 0
 
         ' The fourth argument sets the item's Name. It does not bind a shortcut key.
         tsmiCut = New ToolStripMenuItem("Cu&t", Nothing, AddressOf tsmiCut_Click, "^X")
@@ -147,6 +149,7 @@ Partial Public Class RosterStripAPIv2_0
                 tsmiOpenUntilRequired = New ToolStripMenuItem("Open until required", Nothing, AddressOf tsmiOpenUntilRequired_Click, _
                                                               "+F3")
                 mnuRightClickItems.Add(tsmiOpenUntilRequired)
+                FIRST_ROLE_MENU_INDEX += 3
             End If
 
             tsmiUntilClose = New ToolStripMenuItem("Until &close", Nothing, AddressOf tsmiUntilClose_Click, "^9")
@@ -154,6 +157,8 @@ Partial Public Class RosterStripAPIv2_0
 
             tsmiUntilRequired = New ToolStripMenuItem("Until &required", Nothing, AddressOf tsmiUntilRequired_Click, "^0")
             mnuRightClickItems.Add(tsmiUntilRequired)
+            ' The separator and the three Until entries.
+            FIRST_ROLE_MENU_INDEX += 4
 
             ' The patient-based entries also depend on ShowUntilCloseAndRequired, as well as this
             ' setting.
@@ -173,6 +178,7 @@ Partial Public Class RosterStripAPIv2_0
                 tsmiFromPatientUntilRequired = New ToolStripMenuItem("From first patient until required", Nothing, _
                                                                      AddressOf tsmiFromPatientUntilRequired_Click, "+F6")
                 mnuRightClickItems.Add(tsmiFromPatientUntilRequired)
+                FIRST_ROLE_MENU_INDEX += 4
             End If
         End If
 

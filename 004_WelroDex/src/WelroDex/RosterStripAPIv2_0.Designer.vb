@@ -48,18 +48,6 @@ Partial Class RosterStripAPIv2_0
         mInit.IsActive = ShowUntilCloseAndRequired
         Me.ShowShiftsInFilteredDepartmentOnly = ShowShiftsInFilteredDepartmentOnly
 
-        If ShowUntilCloseAndRequired Then
-            FIRST_ROLE_MENU_INDEX += 4
-
-            If _comodFiles.GarviDex.AllowFromOpenExtendedTypes Then
-                FIRST_ROLE_MENU_INDEX += 3
-            End If
-
-            If _comodFiles.GarviDex.Custom.AllowMedicalOpenExtendedTypes Then
-                FIRST_ROLE_MENU_INDEX += 4
-            End If
-        End If
-
         Initialise(DateTime,
                    Span,
                    BlockMinutes,
@@ -127,19 +115,6 @@ Partial Class RosterStripAPIv2_0
         mInit.Index = DefaultSplitMins
         mInit.IsActive = ShowUntilCloseAndRequired
         Me.ShowShiftsInFilteredDepartmentOnly = ShowShiftsInFilteredDepartmentOnly
-
-        If ShowUntilCloseAndRequired Then
-            FIRST_ROLE_MENU_INDEX += 4
-
-            If _comodFiles.GarviDex.AllowFromOpenExtendedTypes Then
-                FIRST_ROLE_MENU_INDEX += 3
-            End If
-
-            If _comodFiles.GarviDex.Custom.AllowMedicalOpenExtendedTypes Then
-                FIRST_ROLE_MENU_INDEX += 4
-            End If
-        End If
-
 
         Initialise(DateTime, _
                    Span, _
