@@ -250,7 +250,6 @@ Partial Public Module modAPITimesheetFillv2_0
                     If EmpIDX >= 0 Then
                         hasClock = GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes.Count > 0
                         If hasClock Then
-                            Dim ClockedInAtRole As String = GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes(0).ClockedIntoRole
                             OutRole = GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes(GroupClock_WeekOne.Days(iClockdate).Entries(EmpIDX).ClockTimes.Count - 1)
                             ' InRole is the first clock-in of the day, falling back to the first
                             ' entry when none is a clock-in. OutRole is always the last entry.
@@ -270,7 +269,6 @@ Partial Public Module modAPITimesheetFillv2_0
                     If EmpIDX >= 0 Then
                         hasClock = GroupClock_WeekTwo.Days(iClockdate - 7).Entries(EmpIDX).ClockTimes.Count > 0
                         If hasClock Then
-                            Dim ClockedInAtRole As String = GroupClock_WeekTwo.Days(iClockdate - 7).Entries(EmpIDX).ClockTimes(0).ClockedIntoRole
                             Dim Day As Integer = iClockdate - 7
                             OutRole = GroupClock_WeekTwo.Days(Day).Entries(EmpIDX).ClockTimes(GroupClock_WeekTwo.Days(Day).Entries(EmpIDX).ClockTimes.Count - 1)
                             InRole = GroupClock_WeekTwo.Days(Day).Entries(EmpIDX).ClockTimes(0)
