@@ -11,40 +11,35 @@ Partial Public Class Utils
 
         Dim SubTtl(0, 0) As Double
         Dim GrandTotal(0) As Double
-        Dim DataOK As Boolean = False
         Dim Data As DataTable = Nothing
         Dim Result As DataTable = Nothing
         Try
             ' If the query fails, GetDataSet shows its error and returns Nothing, and nothing is
             ' loaded.
             Data = GetDataSet(ParentForm, Sql, dbCon, False).Tables(0)
-            DataOK = True
             Dim f As Integer = Data.Columns.Count
         Catch ex As Exception
-            DataOK = False
             Exit Sub
         End Try
         ' Callers must pass TotalColumns and Group; both are read without a Nothing check.
         Dim cnt3 As Integer = TotalColumns.Count - 1
 
         Dim c As Integer
-        If DataOK Then
-            Result = New DataTable
-            For c = 0 To Group.Count - 1
-                Group(c) = Group(c).ToUpper
-            Next
-            For Each Col As DataColumn In Data.Columns
-                Dim ResultCol As DataColumn
-                ResultCol = Result.Columns.Add(Col.ColumnName)
-                ' Group columns are typed String so the "[SUBTOTAL] value" labels fit whatever the
-                ' source type was.
-                If Group.Contains(Col.ColumnName.ToUpper) Then
-                    ResultCol.DataType = GetType(String)
-                Else
-                    ResultCol.DataType = Col.DataType
-                End If
-            Next
-        End If
+        Result = New DataTable
+        For c = 0 To Group.Count - 1
+            Group(c) = Group(c).ToUpper
+        Next
+        For Each Col As DataColumn In Data.Columns
+            Dim ResultCol As DataColumn
+            ResultCol = Result.Columns.Add(Col.ColumnName)
+            ' Group columns are typed String so the "[SUBTOTAL] value" labels fit whatever the
+            ' source type was.
+            If Group.Contains(Col.ColumnName.ToUpper) Then
+                ResultCol.DataType = GetType(String)
+            Else
+                ResultCol.DataType = Col.DataType
+            End If
+        Next
 
         Try
 
