@@ -153,8 +153,6 @@ Partial Public Class SimpleSalonAPI
         Dim fromDateStr As String
         Dim toDateStr As String
         Dim includeCanceled As Boolean
-        Dim fDateUniversal As Date
-        Dim tDateUniversal As Date
         Dim wClient As WebClient
         Dim SSurlFull As String
         Dim resp As String
@@ -170,12 +168,10 @@ Partial Public Class SimpleSalonAPI
         baseUrl = CStr(LookupString(653068))
         For l = 0 To authTokens.Count - 1
             rosterData = authTokens(l)
-            fDateUniversal = FromDate
-            fromDateStr = fDateUniversal.ToString("yyyy-MM-dd")
+            fromDateStr = FromDate.ToString("yyyy-MM-dd")
             ' One day is added so the whole ToDate is included; a ToDate of the 10th sends the
             ' 11th.
-            tDateUniversal = ToDate.AddDays(1)
-            toDateStr = tDateUniversal.ToString("yyyy-MM-dd")
+            toDateStr = ToDate.AddDays(1).ToString("yyyy-MM-dd")
             includeCanceled = True
 
             urlParams = baseUrl.Replace("{id}", rosterData)
