@@ -89,11 +89,7 @@ Partial Public Class SimpleSalonAPI
         If UseSiteInfo.IsMasterSite Then
             AuthToken = UseSiteInfo.LastAuthToken
             If AuthToken Is Nothing Then
-                UseSiteInfo.LastAuthToken = New AuthTokenInfo
-                With UseSiteInfo.LastAuthToken
-                    .RequestItem = New AuthTokenRequest(UseSiteInfo.UserName, UseSiteInfo.Password, UseSiteInfo.CompanyIDs.Item(0))
-                    .TokenItem = .RequestItem.Authenticate
-                End With
+                SignInWithOwnCredentials(UseSiteInfo)
                 AuthToken = UseSiteInfo.LastAuthToken
             End If
         Else
@@ -105,11 +101,7 @@ Partial Public Class SimpleSalonAPI
             ' company ID (this throws if CompanyIDs is empty), then saves the new token.
             If AuthToken Is Nothing Then
                 AuthToken = New AuthTokenInfo
-                MasterSS.LastAuthToken = New AuthTokenInfo
-                With MasterSS.LastAuthToken
-                    .RequestItem = New AuthTokenRequest(MasterSS.UserName, MasterSS.Password, MasterSS.CompanyIDs.Item(0))
-                    .TokenItem = .RequestItem.Authenticate
-                End With
+                SignInWithOwnCredentials(MasterSS)
                 MasterSS.doWrite()
                 AuthToken = MasterSS.LastAuthToken
             End If
@@ -130,6 +122,18 @@ Partial Public Class SimpleSalonAPI
 
         Return UseSiteInfo.LastAuthToken.TokenItem.success
     End Function
+
+    ''' <summary>
+    ''' Stores a new token in Site.LastAuthToken, signed in with the site's own user name, password
+    ''' and first company ID (this throws if CompanyIDs is empty). The site record is not saved.
+    ''' </summary>
+    Private Shared Sub SignInWithOwnCredentials(Site As SimpleSalonSiteInfo)
+        Site.LastAuthToken = New AuthTokenInfo
+        With Site.LastAuthToken
+            .RequestItem = New AuthTokenRequest(Site.UserName, Site.Password, Site.CompanyIDs.Item(0))
+            .TokenItem = .RequestItem.Authenticate
+        End With
+    End Sub
 
     ''' <summary>
     ''' Only saves the site record, so a refreshed token persists; the service is not signed out.
