@@ -258,8 +258,6 @@ Partial Public Module _comodMain
         ' instead of the API.
         If My.Application.CommandLineArgs.Count = 5 Then
             LocationOptionsFile.Read(Form, gLocationOptions)
-
-            LocOpts = LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(gLocationOptions, gCurrentLoginSettings)
         Else
             If ForcePrivateCloudForSingleSites Then
                 If Not LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.GetFirstAvailable(Form, modSession.Username, gOrigLocationOptions, gLocationOptions, False, False) Then
@@ -274,10 +272,10 @@ Partial Public Module _comodMain
                     Return False
                 End If
             End If
-
-            'load up the location options and set as in frmStart, always done here even for cache source type.
-            LocOpts = LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(gLocationOptions, gCurrentLoginSettings)
         End If
+
+        'load up the location options and set as in frmStart, always done here even for cache source type.
+        LocOpts = LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0.ConvertToOldLocOptsFormat(gLocationOptions, gCurrentLoginSettings)
 
         If Not UserSettingsUtilsv2_0.modAPIUserSettingsv2_0.Read(Form, modSession.Username, Nothing, UserSettings, False, SuppressAllErrorMessages) Then
             Return False
