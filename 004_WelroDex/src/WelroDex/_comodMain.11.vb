@@ -153,12 +153,7 @@ Partial Module _comodMain
     ''' </summary>
     Public Function PrintedSplits(ByVal RosterSplits As clHoursRoster.clSplits, ByVal payUse As clGroups.clPayGroup, Optional ByVal StaffIndex As Integer = -1, Optional ByVal gStaff As clStaff = Nothing) As clHoursRoster.clSplits
         Dim Result As New clHoursRoster.clSplits
-        If RosterSplits.Count > 0 AndAlso Not IsNoRosterPrintSplit(RosterSplits(0), payUse, StaffIndex, gStaff) Then
-            Dim FirstSplit As clHoursRoster.clSplit = RosterSplits(0)
-            Result.Add(FirstSplit.Department, New clPeriod(FirstSplit.Span), FirstSplit.RoleType, FirstSplit.IsLastSplitForDay, FirstSplit.SendOnSMS, FirstSplit.EndShiftType)
-            FirstSplit = Nothing
-        End If
-        For i As Integer = 1 To RosterSplits.Count - 1
+        For i As Integer = 0 To RosterSplits.Count - 1
             If IsNoRosterPrintSplit(RosterSplits(i), payUse, StaffIndex, gStaff) Then Continue For
             Dim ThisSplit As clHoursRoster.clSplit = RosterSplits(i)
             Result.Add(ThisSplit.Department, New clPeriod(ThisSplit.Span), ThisSplit.RoleType, ThisSplit.IsLastSplitForDay, ThisSplit.SendOnSMS, ThisSplit.EndShiftType)
