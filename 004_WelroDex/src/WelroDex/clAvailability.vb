@@ -146,12 +146,7 @@ Public Class clAvailability
         ' removed.
         If _CurrentAvailabilityByStaff.ContainsKey(ThisItem.StaffCode) Then
             For Pos As Integer = 0 To _CurrentAvailabilityByStaff(ThisItem.StaffCode).Count - 1
-                If Not _CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos).StaffCode = ThisItem.StaffCode Then Continue For
-                Dim CheckSameStart As Boolean = (_CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos).StartDate = ThisItem.StartDate)
-                Dim CheckSameEnd As Boolean = (_CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos).EndDate = ThisItem.EndDate)
-                Dim CheckSameCycle As Boolean = (_CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos).FortnightlyCycle = ThisItem.FortnightlyCycle)
-                Dim CheckGone As Boolean = (CheckSameStart And CheckSameEnd And CheckSameCycle) AndAlso _CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos) Is ThisItem
-                If CheckGone Then
+                If _CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos) Is ThisItem Then
                     _CurrentAvailabilityByStaff(ThisItem.StaffCode).RemoveAt(Pos)
                     Exit For
                 End If
