@@ -375,10 +375,10 @@ Public Class clDB_Clock_On
             blCreate2ndShift = False
         Else
             Dim dtAdd1 As Date = dtEndTime1.AddDays(1)
-            dtEndTime1 = New Date(dtEndTime1.Date.Year, dtEndTime1.Date.Month, dtEndTime1.Date.Day, 0, 0, 0)
+            dtEndTime1 = dtEndTime1.Date
 
             Dim dtNextDay As Date = dtEndTime1.AddDays(1)
-            dtStartTime2 = New Date(dtNextDay.Date.Year, dtNextDay.Date.Month, dtNextDay.Date.Day, 0, 0, 0)
+            dtStartTime2 = dtNextDay
             dtEndTime2 = dtAdd1
 
             intBreak2 = 0
