@@ -655,6 +655,8 @@ Public Class clDB_HR3
         strError = ""
         strAPIKey = ""
 
+        Dim Refreshed As Boolean = False
+
         If GetCompanyFileForMapping(Form, Mappings, SiteName, strAPIKey) Then
             strError = _comodHR3.SetAccessToken(SiteName, strAPIKey)
             If strError = "" Then
@@ -664,26 +666,17 @@ Public Class clDB_HR3
                     ' Pay items are sorted by name for the selection list.
                     outPayCats.Sort(Function(x, y) x.Name.CompareTo(y.Name))
 
-                    Form.UseWaitCursor = False
-                    Form.Enabled = True
-                    Return True
+                    Refreshed = True
 
                 Else
                     MessageBox.Show(Form, strError, "WageLoch API")
-                    Form.UseWaitCursor = False
-                    Form.Enabled = True
-                    Return False
                 End If
-            Else
-                Form.UseWaitCursor = False
-                Form.Enabled = True
-                Return False
             End If
-        Else
-            Form.UseWaitCursor = False
-            Form.Enabled = True
-            Return False
         End If
+
+        Form.UseWaitCursor = False
+        Form.Enabled = True
+        Return Refreshed
 
     End Function
     ''' <summary>
