@@ -367,23 +367,21 @@ Public Class clDB_IPayroll
         Form.UseWaitCursor = True
         Me.UserID = UserID : APIPwd = Password
         Dim outError As String = "" : Dim FullSiteName As String = ""
-        If GetCompanyFileForMapping(Form, Mappings, SiteName, FullSiteName) = False Then
-            Form.UseWaitCursor = False : Form.Enabled = True : RefreshTimesheetColumnCodeList = False : Exit Function
-        Else
+        Dim Refreshed As Boolean = False
+        If GetCompanyFileForMapping(Form, Mappings, SiteName, FullSiteName) Then
             outError = _comodIPayroll.SetCompanyInfo(SiteName, FullSiteName, Me.UserID, APIPwd, _comodFiles.GlobalSettings.MYOB.AllocTSToDay = False)
             If outError = "" Then
                 outPayCats = New List(Of Xero.modXero.clsPayCat)
-                If _comodIPayroll.GetPayCats(Form, outPayCats, outError) = False Then
+                If _comodIPayroll.GetPayCats(Form, outPayCats, outError) Then
+                    Refreshed = True
+                Else
                     MessageBox.Show(Form, outError, "Pay Codes Error")
-                    Form.UseWaitCursor = False : Form.Enabled = True : RefreshTimesheetColumnCodeList = False : Exit Function
                 End If
-            Else
-                Form.UseWaitCursor = False : Form.Enabled = True : RefreshTimesheetColumnCodeList = False : Exit Function
             End If
         End If
         Form.UseWaitCursor = False
         Form.Enabled = True
-        Return True
+        Return Refreshed
     End Function
     ''' <summary>
     ''' Resolves the company file for a store in one of three ways. When MYOBBySite is set, it uses
