@@ -100,13 +100,14 @@ Public Class clDB_MYOB_Advanced_CSV
 
 			Public Function BuildSummary(pPeriodEndDate As Date) As String
 				Dim Result As String = ""
+				Dim NameField As String = FullName.Replace(",", " ")
 
 				For I As Integer = 0 To Lines.Count - 1
 					If Result.Length > 0 Then
 						Result &= modZalnoRa._DB_LINE_DELIMITER
 					End If
 
-					Result &= PayrollCode & "," & FullName.Replace(",", " ") & "," & Lines(I).Job & "," & Lines(I).Category & "," & Lines(I).Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & "," & Format(Lines(I).Hours, "0.00") & ",," & PayrollCode & "," & FullName.Replace(",", " ") & "," & Lines(I).Job & "," & Lines(I).Category & "," & pPeriodEndDate.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & ","
+					Result &= PayrollCode & "," & NameField & "," & Lines(I).Job & "," & Lines(I).Category & "," & Lines(I).Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & "," & Format(Lines(I).Hours, "0.00") & ",," & PayrollCode & "," & NameField & "," & Lines(I).Job & "," & Lines(I).Category & "," & pPeriodEndDate.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & ","
 				Next
 
 				Return Result
