@@ -56,17 +56,9 @@ Public Class clDB_Quickbooks
    End Function
 
     Function Finish_Current_Store(SiteName As String, FullSiteName As String, RunningParallel As Boolean, PayrollFormat As modEnums.enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, useSubmit As clSubmitted, Success As Boolean, ComparisonOnly As Boolean, Departments As clDepartments, Allowances As Core.APIDictionaryList(Of String, Core.Allowance), ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Finish_Current_Store
-      ' Each step has its own Try, so a failed EndSession still closes the connection. Errors are
-      ' discarded and the result is always True.
+      ' Errors are discarded and the result is always True.
       If Session IsNot Nothing Then
-         Try
-            Session.EndSession()
-         Catch
-         End Try
-         Try
-            Session.CloseConnection()
-         Catch
-         End Try
+         EndSessionQuietly()
          Try
             Session = Nothing
          Catch
@@ -75,6 +67,21 @@ Public Class clDB_Quickbooks
 
       Return True
    End Function
+
+   ''' <summary>
+   ''' Each step has its own Try, so a failed EndSession still closes the connection. Errors are
+   ''' discarded. Session must not be Nothing.
+   ''' </summary>
+   Private Sub EndSessionQuietly()
+      Try
+         Session.EndSession()
+      Catch
+      End Try
+      Try
+         Session.CloseConnection()
+      Catch
+      End Try
+   End Sub
 
    Function Commit_Transaction(ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Commit_Transaction
       Return True
@@ -689,14 +696,7 @@ Public Class clDB_Quickbooks
          Return False
       Finally
          If Not Session Is Nothing Then
-            Try
-               Session.EndSession()
-            Catch
-            End Try
-            Try
-               Session.CloseConnection()
-            Catch
-            End Try
+            EndSessionQuietly()
          End If
       End Try
 
