@@ -271,16 +271,11 @@ Namespace WelroDex
                                     Dim OverwriteXml_Complete As String = StringTable.StringTable.GetMessageText(164654) & StringTable.StringTable.GetMessageText(165788) & StringTable.StringTable.GetMessageText(164750) & StringTable.StringTable.GetMessageText(164768) & OverwriteStatement & SOS_Suffix
 
                                     Dim OverwriteXmlResponse As String = ""
-                                    Try
-                                        Dim OverwriteXmlError As String = ""
-                                        If ReckonApiBridge.SendPayrollRequest(_parentForm, PayrollFormat, OverwriteXml_Complete, OverwriteXmlResponse, OverwriteXmlError, ReckonApiBridge.SyncMode.Hosted, Nothing) = False Then
-                                            modMessageBox.Show(_parentForm, OverwriteXmlError, StringTable.StringTable.GetMessageText(165838))
-                                            Return False
-                                        End If
-                                    Catch ex As Exception
-                                        modMessageBox.Show(_parentForm, Err.Description, StringTable.StringTable.GetMessageText(165838))
+                                    Dim OverwriteXmlError As String = ""
+                                    If ReckonApiBridge.SendPayrollRequest(_parentForm, PayrollFormat, OverwriteXml_Complete, OverwriteXmlResponse, OverwriteXmlError, ReckonApiBridge.SyncMode.Hosted, Nothing) = False Then
+                                        modMessageBox.Show(_parentForm, OverwriteXmlError, StringTable.StringTable.GetMessageText(165838))
                                         Return False
-                                    End Try
+                                    End If
                                 End If
                             End If
 
