@@ -219,14 +219,15 @@ Partial Public Class clDB_Reckon_Hosted
                         NumHours = 0
                         NumMins = 0
                         Numsecs = 0
+                        Dim TimeParts() As String = Split(TimeString, ",")
                         If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H") Then
-                            NumHours = Split(TimeString, ",")(0)
+                            NumHours = TimeParts(0)
                         End If
                         If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("M") Then
-                            NumMins = Split(TimeString, ",")(If(mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H"), 1, 0))
+                            NumMins = TimeParts(If(mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H"), 1, 0))
                         End If
                         If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("S") Then
-                            Numsecs = Split(TimeString, ",")(UBound(Split(TimeString, ",")))
+                            Numsecs = TimeParts(UBound(TimeParts))
                         End If
 
                         Dim tempNumHours As Single
