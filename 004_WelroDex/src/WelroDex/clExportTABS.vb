@@ -925,13 +925,14 @@ Public Class clExportTABS
 
                                         If PayrollFormat = enmPayrollFormat.WAGELINK_DEPARTMENT_XMLS OrElse PayrollFormat = enmPayrollFormat.XML_DEPARTMENTS Then
                                             If SiteDepts.Items.ContainsKey(DepartmentList(DeptListIdx)) Then
+                                                Dim DeptJob As String = If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob)
                                                 ' When the job code contains this marker text, only
                                                 ' the part after the first tab is written. Such a
                                                 ' code must therefore contain a tab.
-                                                If If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob).Contains(Txt.GetMessageText(12144)) Then
-                                                    s2 = s2 & Txt.GetMessageText(182592) & If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob).Split(ControlChars.Tab)(1) & Txt.GetMessageText(182624)
+                                                If DeptJob.Contains(Txt.GetMessageText(12144)) Then
+                                                    s2 = s2 & Txt.GetMessageText(182592) & DeptJob.Split(ControlChars.Tab)(1) & Txt.GetMessageText(182624)
                                                 Else
-                                                    s2 = s2 & Txt.GetMessageText(182592) & If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob) & Txt.GetMessageText(182624)
+                                                    s2 = s2 & Txt.GetMessageText(182592) & DeptJob & Txt.GetMessageText(182624)
                                                 End If
                                             Else
                                                 s2 = s2 & Txt.GetMessageText(182592) & TABSLocationID & Txt.GetMessageText(182624)
