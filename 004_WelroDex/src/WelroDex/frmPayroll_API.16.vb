@@ -1024,9 +1024,7 @@ Namespace WelroDex
                             Dim filename As String = timesheetFiles.Item(Counter)
 
                             If File.Exists(filename) Then
-                                Dim attachment As New MemoryStream(File.ReadAllBytes(filename), False)
-                                Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(filename, attachment))
-                                attachment.Close()
+                                Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(filename))
                             End If
                         Next
 
@@ -1120,9 +1118,7 @@ Namespace WelroDex
 
                             For xCounter As Integer = 0 To AllSites.Count - 1
                                 If File.Exists(Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)) Then
-                                    Dim attachment As New MemoryStream(File.ReadAllBytes(Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), False)
-                                    Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment((Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), attachment))
-                                    attachment.Close()
+                                    Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(Paths.Timesheet(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) + StringTable.StringTable.GetMessageText(17466) + AllSites.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)))
                                 End If
                             Next
 
@@ -1290,9 +1286,7 @@ Namespace WelroDex
 
                                     For xCounter As Integer = 0 To ListOfAttachements.Count - 1
                                         If File.Exists(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)) Then
-                                            Dim attachment As New MemoryStream(File.ReadAllBytes(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)), False)
-                                            EmailMessage.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342), attachment))
-                                            attachment.Close()
+                                            EmailMessage.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(Paths.Timesheet(Cloud.Session.modSession.Host, PayrollItems.Item(Counter).SiteName) + StringTable.StringTable.GetMessageText(17466) + ListOfAttachements.Item(xCounter) + StringTable.StringTable.GetMessageText(26342)))
                                         End If
                                     Next
 
