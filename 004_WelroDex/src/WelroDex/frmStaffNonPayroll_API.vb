@@ -427,12 +427,12 @@ Public Class frmStaffNonPayroll_API
                             sDeptsJSON = JSONSerialise(_comodFiles.Depts, New String() {})
                         End If
 
-                        Using msStaff As New MemoryStream(Encoding.ASCII.GetBytes(sStaffJSON), 0, Encoding.ASCII.GetByteCount(sStaffJSON), False, True)
+                        Using msStaff As New MemoryStream(Encoding.ASCII.GetBytes(sStaffJSON), False)
                             clMessage.Attachments.Add(New EmailMessage.Attachment(StringTable.StringTable.GetMessageText(16502), msStaff))
                             msStaff.Close()
                         End Using
 
-                        Using msDepts As New MemoryStream(Encoding.ASCII.GetBytes(sDeptsJSON), 0, Encoding.ASCII.GetByteCount(sDeptsJSON), False, True)
+                        Using msDepts As New MemoryStream(Encoding.ASCII.GetBytes(sDeptsJSON), False)
                             clMessage.Attachments.Add(New EmailMessage.Attachment(StringTable.StringTable.GetMessageText(16524), msDepts))
                             msDepts.Close()
                         End Using
