@@ -577,8 +577,7 @@ Public Class PayrollExportTests
             _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.PRECEDA
             Dim myob = Mapped("Ord", "$12")
             myob.CompanyFiles = New List(Of clGlobalSettings.MyobSettings.clCoFile) From {New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "harbourcafe", .CompanyFile = "HC", .JobNumber = "J1"}}
-            Dim db As PayrollExporter.IAppInfo = New clDB_Preceda
-            Assert.True(db.Initialise(Nothing, myob, dir, Monday.AddDays(6)))
+            Dim db = StoreExporter(dir, myob)
 
             Assert.Equal("", ExportStore(dir, myob, staff, sub1, False, "Harbour Cafe", db))
             db.Finalise(myob)
@@ -605,8 +604,7 @@ Public Class PayrollExportTests
             _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.NORVOTOR
             Dim myob = Mapped("Ord", "Timesheet Column~ORD", "OT15", "Hours~OT15")
             myob.CompanyFiles = New List(Of clGlobalSettings.MyobSettings.clCoFile) From {New clGlobalSettings.MyobSettings.clCoFile With {.SiteName = "WA_PrideNex", .CompanyFile = "PN"}}
-            Dim db As PayrollExporter.IAppInfo = New clDB_Norvotor
-            Assert.True(db.Initialise(Nothing, myob, dir & Path.DirectorySeparatorChar, Monday.AddDays(6)))
+            Dim db = StoreExporter(dir & Path.DirectorySeparatorChar, myob)
 
             Assert.Equal("", ExportStore(dir, myob, staff, sub1, False, "PrideNex WA", db, "WA_PrideNex"))
 
