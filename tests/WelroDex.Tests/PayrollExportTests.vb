@@ -404,16 +404,11 @@ Public Class PayrollExportTests
     ''' <summary>A member whose termination date lies after the period keeps the wage rate the export pays.</summary>
     <Fact>
     Public Sub StaffLeavingAfterThePeriodKeepTheirWageRate()
-        Dim dir = TempDir()
-        Try
-            Dim staff As New Core.StaffList
-            staff.Items.Add(Person("1", "E100"))
-            staff.Items(0).TerminationDate.Set = True
-            staff.Items(0).TerminationDate.Value = Monday.AddDays(30)
-            Assert.Equal(30.0F, Submitted(dir, staff, 0, 0, 60).GetWageRate(staff.Items(0).Code))
-        Finally
-            Directory.Delete(dir, True)
-        End Try
+        Dim staff As New Core.StaffList
+        staff.Items.Add(Person("1", "E100"))
+        staff.Items(0).TerminationDate.Set = True
+        staff.Items(0).TerminationDate.Value = Monday.AddDays(30)
+        Assert.Equal(30.0F, Submitted(Path.GetTempPath, staff, 0, 0, 60).GetWageRate(staff.Items(0).Code))
     End Sub
 
     ''' <summary>
