@@ -370,14 +370,14 @@ Friend Class PayrollExportForm
                     fileName = StringTable.StringTable.GetMessageText(170306) & App.RosterHelpers.DefaultSiteName & StringTable.StringTable.GetMessageText(5448) & submittedItem.StartDate.ToString(StringTable.StringTable.GetMessageText(148510)) & StringTable.StringTable.GetMessageText(26342)
                     timesheetFile = _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & fileName
                     If System.IO.File.Exists(timesheetFile) Then
-                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(timesheetFile), 0, 0, False, True)
+                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(timesheetFile), False)
                         email.Attachments.Add(New EmailMessage.Attachment(fileName, fileStream))
                         fileStream.Close()
                     End If
                 Else
                     timesheetFile = _comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(163274)
                     If System.IO.File.Exists(timesheetFile) Then
-                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(timesheetFile), 0, 0, False, True)
+                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(timesheetFile), False)
                         email.Attachments.Add(New EmailMessage.Attachment(StringTable.StringTable.GetMessageText(369912), fileStream))
                         fileStream.Close()
                     End If
@@ -385,7 +385,7 @@ Friend Class PayrollExportForm
 
                 For attachmentIndex = 0 To attachmentNames.Count - 1
                     If System.IO.File.Exists(_comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342)) Then
-                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(_comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342)), 0, 0, False, True)
+                        fileStream = New System.IO.MemoryStream(System.IO.File.ReadAllBytes(_comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342)), False)
                         email.Attachments.Add(New EmailMessage.Attachment(_comodFiles.Paths.Timesheet(WelroDex.Cloud.Session.modSession.Host, WelroDex.Cloud.Session.modSession.Username) & StringTable.StringTable.GetMessageText(17466) & attachmentNames(attachmentIndex) & StringTable.StringTable.GetMessageText(26342), fileStream))
                         fileStream.Close()
                     End If
