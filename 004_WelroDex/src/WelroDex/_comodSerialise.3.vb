@@ -261,8 +261,7 @@ Partial Public Module _comodSerialise
                     Dim EmailMsg As New ObsaTo.Core.EmailMessage("", "developer@mail.example", "BEFORE and AFTER ClockTimes Like Sam said with between them Mobile ClockFile" & Cloud.Session.modSession.Username & "", "", "", "", "", False)
                     #Region "BEFORE Version"
                     Dim beforedata As String = ObsaTo.Core.JSONSerialise(clkBefore)
-                    Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(beforedata), 0,
-                             System.Text.Encoding.ASCII.GetBytes(beforedata).Length, writable:=False, publiclyVisible:=True)
+                    Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(beforedata), writable:=False)
                         EmailMsg.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("BEFORE.ass.txt", ms))
                         ms.Close()
                     End Using
@@ -270,8 +269,7 @@ Partial Public Module _comodSerialise
                     EmailMsg.HTMLBody = "An Error In Procedure " & ErrorMsg & " has caused you a call<br />"
                     #Region "AFTER Version"
                     Dim afterdata As String = ObsaTo.Core.JSONSerialise(clkAfter)
-                    Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(afterdata), 0,
-                            System.Text.Encoding.ASCII.GetBytes(afterdata).Length, writable:=False, publiclyVisible:=True)
+                    Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(afterdata), writable:=False)
                         EmailMsg.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("AFTER.ass.txt", ms))
                         ms.Close()
                     End Using
@@ -286,8 +284,7 @@ Partial Public Module _comodSerialise
                         End If
                         mobiledata &= MobileClockFile(i)
                     Next
-                    Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(mobiledata), 0,
-                            System.Text.Encoding.ASCII.GetBytes(mobiledata).Length, writable:=False, publiclyVisible:=True)
+                    Using ms As New MemoryStream(System.Text.Encoding.ASCII.GetBytes(mobiledata), writable:=False)
                         EmailMsg.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("MobileClockFile_FileName.ass.txt", ms))
                         ms.Close()
                     End Using

@@ -274,12 +274,12 @@ Partial Public Module _comodSerialise
                         PayGroupJson = ObsaTo.Core.JSONSerialise(PayGroup)
                     End If
 
-                    Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), 0, Encoding.ASCII.GetByteCount(StaffJson), False, True)
+                    Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), False)
                         Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("", StaffStream))
                         StaffStream.Close()
                     End Using
 
-                    Using PayGroupStream As New MemoryStream(Encoding.ASCII.GetBytes(PayGroupJson), 0, Encoding.ASCII.GetByteCount(PayGroupJson), False, True)
+                    Using PayGroupStream As New MemoryStream(Encoding.ASCII.GetBytes(PayGroupJson), False)
                         Email.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment("", PayGroupStream))
                         PayGroupStream.Close()
                     End Using

@@ -118,11 +118,11 @@ Partial Public Module _comodSerialise
                     If inPayGroup IsNot Nothing Then
                         SubmittedTotalTimeString = ObsaTo.Core.JSONSerialise(inPayGroup)
                     End If
-                    Using streamRosterStaffSubmitted As New MemoryStream(Encoding.ASCII.GetBytes(RosterStaffSubmittedJSON), 0, Encoding.ASCII.GetByteCount(RosterStaffSubmittedJSON), False, True)
+                    Using streamRosterStaffSubmitted As New MemoryStream(Encoding.ASCII.GetBytes(RosterStaffSubmittedJSON), False)
                         EmailMessageToSend.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(StringTable.StringTable.GetMessageText(16502), streamRosterStaffSubmitted))
                         streamRosterStaffSubmitted.Close()
                     End Using
-                    Using streamSubmittedTotalTimes As New MemoryStream(Encoding.ASCII.GetBytes(SubmittedTotalTimeString), 0, Encoding.ASCII.GetByteCount(SubmittedTotalTimeString), False, True)
+                    Using streamSubmittedTotalTimes As New MemoryStream(Encoding.ASCII.GetBytes(SubmittedTotalTimeString), False)
                         EmailMessageToSend.Attachments.Add(New ObsaTo.Core.EmailMessage.Attachment(StringTable.StringTable.GetMessageText(278616), streamSubmittedTotalTimes))
                         streamSubmittedTotalTimes.Close()
                     End Using

@@ -157,12 +157,12 @@ Partial Public Module modAPIStaffv2_0
                                 DNames = Core.JSONSerialise(Depts)
                             End If
 
-                            Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), 0, Encoding.ASCII.GetByteCount(StaffJson), False, True)
+                            Using StaffStream As New MemoryStream(Encoding.ASCII.GetBytes(StaffJson), False)
                                 Mail.Attachments.Add(New Core.EmailMessage.Attachment(StringTable.StringTable.GetMessageText(16502), StaffStream))
                                 StaffStream.Close()
                             End Using
 
-                            Using DeptStream As New MemoryStream(Encoding.ASCII.GetBytes(DNames), 0, Encoding.ASCII.GetByteCount(DNames), False, True)
+                            Using DeptStream As New MemoryStream(Encoding.ASCII.GetBytes(DNames), False)
                                 Mail.Attachments.Add(New Core.EmailMessage.Attachment(CStr(CreateObjectFromId(16524)), DeptStream))
                                 DeptStream.Close()
                             End Using
