@@ -191,7 +191,7 @@ Public Class clExportPAYPAC
                             ' which is written as "9.00".
                             Dim Hours As Integer = useSubmit.Rows(iLoop).GetSplitColumnMinutes(jCol, UseDeptName) + IIf(iDept = 0, useSubmit.Rows(iLoop).Adjustments(jCol) * 60, 0)
 
-                            If Hours <> 0 Then
+                            If Hours <> 0 AndAlso MultiplierColumnIndex <> -1 Then
 
                                 Dim Rate As Single = 0
                                 Code = payUse.Columns(MultiplierColumnIndex).PayrollCode
@@ -471,7 +471,7 @@ Public Class clExportPAYPAC
 
                             Dim Hours As Integer = useSubmit.Rows(iLoop).GetSplitColumnMinutes(jCol, UseDeptName) + IIf(iDept = 0, useSubmit.Rows(iLoop).Adjustments(jCol) * 60, 0)
 
-                            If Hours <> 0 Then
+                            If Hours <> 0 AndAlso MultiplierColumnIndex <> -1 Then
 
                                 Dim Rate As Single = 0
                                 Code = PayrollPayGroup.Columns(MultiplierColumnIndex).PayrollCode
