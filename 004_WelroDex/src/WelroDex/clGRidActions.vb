@@ -58,7 +58,12 @@ Public Class clGRidActions
                 AsList.Add(column)
             Next
 
-            Return ColAction
+            AsList = (From c In AsList Order By c.Sequence).ToList
+            Dim R As New clUnSortedList(Of String, ClColumnProperties)
+            For Each column In AsList
+                R.Add(column.ColName, column)
+            Next
+            Return R
 
         End Get
     End Property
@@ -270,6 +275,7 @@ Public Class clGRidActions
                 ColAction.Add(ColumnName, Props)
             End If
             Props = value
+            ColAction.Item(ColumnName) = Props
             If Props.GroupBy = True Then
                 If GroupColumnOrder.Contains(ColumnName) = False Then
                     GroupColumnOrder.Add(ColumnName)
@@ -457,7 +463,7 @@ Public Class clGRidActions
         FixedStyle.Font = New Font(Font.FontFamily, Font.Size, FontStyle.Regular)
         FixedStyle.ForeColor = ForeColor
 
-        Dim NormalStyle As CellStyle = ForGrid.Styles.Item(CellStyleEnum.Subtotal3)
+        Dim NormalStyle As CellStyle = ForGrid.Styles.Item(CellStyleEnum.Subtotal4)
         NormalStyle.BackColor = LightenColor(BackColor, 0.7)
         NormalStyle.Font = New Font(Font.FontFamily, Font.Size, FontStyle.Regular)
         NormalStyle.ForeColor = ForeColor
