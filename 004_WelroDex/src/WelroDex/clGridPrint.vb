@@ -99,9 +99,9 @@ Public Class clGridPrint
             .BorderStyle = C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.None
             .ExtendLastCol = True
             .VisualStyle = C1.Win.C1FlexGrid.VisualStyle.System
-            ' Rows(.Rows.Fixed) is indexed directly, so the grid needs at least one row below the
-            ' fixed rows. When that first row is hidden, the fixed count drops by one.
-            If Not .Rows(.Rows.Fixed).Visible Then
+            ' Rows(.Rows.Fixed) is read only when the grid has a row below the fixed rows.
+            ' When that first row is hidden, the fixed count drops by one.
+            If .Rows.Count > .Rows.Fixed AndAlso Not .Rows(.Rows.Fixed).Visible Then
                 .Rows.Fixed -= 1
             End If
             .Redraw = True
@@ -148,6 +148,7 @@ Public Class clGridPrint
         iFromPage = FromPage
         iToPage = ToPage
         ColumnsToRepeat = ColsToRepeatOnLeft
+        Me.AltRowColor = AltRowColor
         Me.ShrinkToFit = ShrinkToFit
         PrepGrid(ffGrid)
         ' PrepGrid sets Spill merging, so the source grid's merge settings are reapplied
@@ -509,6 +510,7 @@ Public Class clGridPrint
         rc = ev.PageBounds
         bottomRight = New Point(rc.Width, CInt(fromx))
         ev.Graphics.DrawLine(p, topLeft, bottomRight)
+        p.Dispose()
         ' The grid starts 6 units below the rule.
         PDR.FirstPageY = CInt(fromx + iGap * 3)
     End Sub
@@ -558,6 +560,8 @@ Public Class clGridPrint
         Dim Len1 As SizeF = ev.Graphics.MeasureString(s, ffont)
         j = CInt(j0 - Len1.Width)
         ev.Graphics.DrawString(s, ffont, Brushes.Black, j, i)
+        p.Dispose()
+        ffont.Dispose()
     End Sub
 
     ''' <summary>
