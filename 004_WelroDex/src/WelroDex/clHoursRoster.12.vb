@@ -239,7 +239,6 @@ Partial Public Class clHoursRoster
                             ReturnValue &= "<div class='split'>" & If(RosterSplits(Z).Department <> "", "<span class='" & RosterSplits(Z).Department.Replace("REM", "") & "'>" & If(Dept = "", "", "<Span Class=Department> ") & Dept & "</span>" & If(Dept = "", "", "</Span><br/>"), "")
                             ReturnValue &= "<span class='times'>" & StartTimespan & "-" & EndTimeSpan & "</span><br/>"
                             ReturnValue &= If(RosterSplits(Z).RoleType = "", "", "<span class='" & RosterSplits(Z).RoleType.Replace("REM", "") & " roleName'>" & RosterSplits(Z).RoleType & "*</span> &nbsp; ") & "</div>"
-                            outDepts.Add(RosterSplits(Z).Department)
                         Else
                             ReturnValue &= "<div class='split'>"
                             ReturnValue &= "<span class='times'>" & StartTimespan & "-" & EndTimeSpan & "</span> "
