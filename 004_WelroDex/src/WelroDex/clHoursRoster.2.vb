@@ -47,10 +47,7 @@ Partial Public Class clHoursRoster
                         rowCurr = Rows(intStfIdx)
                     End If
 
-                    ' Both split lists are cleared for each shift. If a staff member has several
-                    ' shifts on the same date, only the last shift's splits remain for that day.
                     rowCurr.Days(i).EndTimeType = enmSplitEnds.NORMAL
-                    rowCurr.Days(i).PaidSplits.Clear()
 
                     For j = 0 To Splits.Count - 1
 
