@@ -153,7 +153,10 @@ Partial Public Class clHoursRoster
                         If _customDeptOrder Then
                             Dim iDeptA As Integer = _siteSettings.Departments.IndexOf(RowA.DepartmentForFirstRosteredSplit())
                             Dim iDeptB As Integer = _siteSettings.Departments.IndexOf(RowB.DepartmentForFirstRosteredSplit())
-                            Return iDeptA.CompareTo(iDeptB)
+                            If iDeptA <> iDeptB Then
+                                Return iDeptA.CompareTo(iDeptB)
+                            End If
+                            Return String.Compare(DeptA, DeptB)
                         Else
                             ' Comparison uses the current culture and is case-sensitive.
                             Return String.Compare(DeptA, DeptB)
