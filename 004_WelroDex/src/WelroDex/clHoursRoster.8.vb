@@ -335,7 +335,7 @@ HtmlEncode(LoopSplits(I).RoleType) & sEmail.sStr.RBracket, "") & DeptCell & sEma
 EmailText & sEmail.sStr.TDEnd_Only
                 End If
                 ' Templates get extra footer text.
-                If RosterType = 0 Then
+                If RosterType = ObsaTo.Core.RosterType.TEMPLATE Then
                     UnderlineText += sEmail.FOOTERTEXTFORTEMPLATES
                 End If
                 ' The message is assembled in this order: cloud header, head parts, name row,
