@@ -284,7 +284,6 @@ Public Class clImportAccruals
                             Dim availableHrs As String = s_cells(availableidx)
                             Dim accruedHrs As String = s_cells(accruedidx)
                             Dim endDateLastRosterPeriodProcessed As New Date(APIEndDateOfLastTSProcessed.Year, APIEndDateOfLastTSProcessed.Month, APIEndDateOfLastTSProcessed.Day, 23, 59, 59)
-                            endDateLastRosterPeriodProcessed = New Date(Now.Year, Now.Month, Now.Day, 23, 59, 59)
                             ' Each of the two balances is checked on its own, so a row can add one
                             ' balance but not the other. CDbl is reached only after IsNumeric has
                             ' passed.
@@ -551,11 +550,11 @@ Public Class clImportAccruals
                                         ' takes the used balance. Names matching none of these are
                                         ' skipped.
                                         If (accrualList(i).ToUpper.Contains("USED")) Then
-                                            AddToSiteInfo(siteInfo, siteCode, staffid, surname, firstname, Now, accrualList(i), usedBalance)
+                                            AddToSiteInfo(siteInfo, siteCode, staffid, firstname, surname, Now, accrualList(i), usedBalance)
                                         ElseIf (accrualList(i).ToUpper.Contains("ACCRUED") OrElse (accrualList(i).ToUpper.Contains("ACCRUAL"))) Then
-                                            AddToSiteInfo(siteInfo, siteCode, staffid, surname, firstname, Now, accrualList(i), accruedBalance)
+                                            AddToSiteInfo(siteInfo, siteCode, staffid, firstname, surname, Now, accrualList(i), accruedBalance)
                                         ElseIf (accrualList(i).ToUpper.Contains("EARNED") OrElse (accrualList(i).ToUpper.Contains("EARNING"))) Then
-                                            AddToSiteInfo(siteInfo, siteCode, staffid, surname, firstname, Now, accrualList(i), earnedBalance)
+                                            AddToSiteInfo(siteInfo, siteCode, staffid, firstname, surname, Now, accrualList(i), earnedBalance)
                                         End If
 
                                     End If
