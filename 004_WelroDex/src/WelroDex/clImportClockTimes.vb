@@ -24,7 +24,7 @@ Public Class clImportClockTimes
                 ' message passed to AddError. AndAlso means the time is checked only after the
                 ' date passes, so a line reports at most one of the two errors.
                 If ValidateDate(entryDate, fullName) AndAlso ValidateTime(entryTime, fullName) Then
-                    Dim entryDateTime As Date = CDate(entryDate & " " & entryTime)
+                    Dim entryDateTime As Date = Date.ParseExact(entryDate & " " & entryTime, "dd/MM/yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture)
                     Dim staffCode As String = staff.Items(index).Code
                     CreateClockTimes(staffCode, entryDateTime, clockPointID, importedDate, employeeClockTimes)
                 Else
@@ -36,9 +36,9 @@ Public Class clImportClockTimes
                 Return False
             End If
         Catch ex As Exception
-            ' Any exception here replaces everything collected in outErrors so far, including a
+            ' Any exception here is appended to what outErrors has collected so far, including a
             ' line with fewer than five fields, which fails at the field reads.
-            outErrors = "File read error: " & vbCrLf
+            outErrors = If(String.IsNullOrEmpty(outErrors), "", outErrors & vbCrLf) & "File read error: " & ex.Message & vbCrLf
             Return False
         End Try
         Return True
