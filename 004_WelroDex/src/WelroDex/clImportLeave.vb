@@ -52,7 +52,7 @@ Public Class clImportLeave
                                             ' The leave is booked to the employee's default
                                             ' department for this site.
                                             Dim defaultDepartment As String = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(staff.Items(staffIndex), siteCode, departmentList)
-                                            AddLeaveEntry(staffCode, CDate(entryDate), CDate(entryStartTime), CDate(entryEndTime), businessStartTime, businessEndTime, _
+                                            AddLeaveEntry(staffCode, DateTime.ParseExact(entryDate, Global.StringTable.StringTable.GetMessageText(12760), System.Globalization.CultureInfo.InvariantCulture), CDate(entryStartTime), CDate(entryEndTime), businessStartTime, businessEndTime, _
                                                           entryType, defaultDepartment, employeeLeave)
 
                                         End If
@@ -81,9 +81,9 @@ Public Class clImportLeave
             End If
 
         Catch ex As Exception
-            ' This replaces outErrors rather than appending to it, so messages already collected
-            ' for earlier lines are lost when this path is taken.
-            outErrors = "Unable to read line - requires atl least 6 comma delimited entries:staff surname, first name, external payroll code, entry date, star time, end time, leave type."
+            ' This appends to outErrors, so messages already collected for earlier lines are kept
+            ' when this path is taken.
+            outErrors = If(nullChecker(outErrors), outErrors + ";" + vbCrLf, "") + "Unable to read line - requires atl least 6 comma delimited entries:staff surname, first name, external payroll code, entry date, star time, end time, leave type."
             Return False
         End Try
         ' The result of AddLeaveEntry is not checked here, so True only means no error was written
@@ -93,7 +93,7 @@ Public Class clImportLeave
 
     ''' <summary>
     ''' Checks only that the date matches the exact format from the string table. The parsed value
-    ''' is discarded, and the caller re-parses it with CDate.
+    ''' is discarded, and the caller re-parses it with the same format.
     ''' </summary>
     Public Function ValidateDate(ByVal entryDate As String, ByRef outError As String) As Boolean
         Dim dateFormat As String = Global.StringTable.StringTable.GetMessageText(12760)
@@ -169,9 +169,9 @@ Public Class clImportLeave
         ' The lookup below runs even when all three fields are empty, using a blank target item.
         If Not String.IsNullOrEmpty(staffLastName) OrElse Not String.IsNullOrEmpty(staffFirstName) OrElse Not String.IsNullOrEmpty(externalPayrollCode) Then
             With targetStaffItem
-                .ExternalPayrollCode = staffLastName 'employee code
+                .ExternalPayrollCode = externalPayrollCode 'employee code
                 .FirstName = staffFirstName
-                .Surname = externalPayrollCode
+                .Surname = staffLastName
             End With
             result = -1
         End If
