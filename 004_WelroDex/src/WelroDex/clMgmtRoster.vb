@@ -191,7 +191,7 @@ Public Class clMgmtRoster
                         If boolNoHours Then
                             boolFromOutsidePayPeriod = True
                             'ON THE DAY
-                            boolNoHours = True
+                            boolNoHours = False
                         End If
                     End If
                 End If
@@ -307,7 +307,7 @@ Public Class clMgmtRoster
                     If idxGroup <> -1 AndAlso WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.UsesFixedHours(PayUse.Groups(idxGroup)) Then
                         If boolNoHours Then
                             boolFromOutsidePayPeriod = True
-                            boolNoHours = True
+                            boolNoHours = False
                         End If
                     End If
                     ' Only staff found in the list get a department check. An unknown non-blank
@@ -406,7 +406,7 @@ Public Class clMgmtRoster
                     If idxGroup <> -1 AndAlso WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.UsesFixedHours(PayUse.Groups(idxGroup)) Then
                         If boolNoHours Then
                             boolFromOutsidePayPeriod = True
-                            boolNoHours = True
+                            boolNoHours = False
                         End If
                     End If
                     boolDepartmentOK = WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.IsInDepartment(SiteStaffList.Item(StaffCode), SiteCode, lstDepts, SiteUserSettings.Departments)
