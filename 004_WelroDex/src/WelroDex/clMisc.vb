@@ -235,7 +235,7 @@ Public Class clPubHols
             Public Function rawGetDaysParts() As List(Of clPeriod)
                 ' An empty list means the whole day, 0:00 to 24:00. A non-empty list is the
                 ' entry's own list, not a copy.
-                If rawDayParts.Count = 0 Then
+                If rawDayParts Is Nothing OrElse rawDayParts.Count = 0 Then
                     Return New List(Of clPeriod) From {New clPeriod(0, 0, 24, 0)}
                 Else
                     Return rawDayParts
