@@ -352,7 +352,7 @@ Public Class clPaySpread
         End Function
 
         ''' <summary>
-        ''' Counts roleless splits plus splits whose role is not listed. Only the listed roles are
+        ''' Counts roleless splits plus splits whose role is listed. Splits in any other role are
         ''' left out.
         ''' </summary>
         Public Function MinutesNotInARole(ExceptForRoles As List(Of String)) As Integer
@@ -360,7 +360,7 @@ Public Class clPaySpread
             MinutesNotInARole = 0
             For I As Integer = 0 To Me.Splits.Count - 1
                 With Me.Splits.Item(I)
-                    If .RoleType = "" OrElse Not ExceptForRoles.Contains(.RoleType) Then MinutesNotInARole += .Span.Minutes
+                    If .RoleType = "" OrElse ExceptForRoles.Contains(.RoleType) Then MinutesNotInARole += .Span.Minutes
                 End With
             Next
 
