@@ -279,10 +279,14 @@ Partial Public Class clPays
 
                 PaySplits = TimesheetUtilsv2_0._Shift.modAPIShift.GetMergedSplits(TimesheetShift, SiteTimesheet.PayGroups.Columns)
 
+                If TimesheetShift.StaffCode <> "" AndAlso Days(DayNum).Rows.IndexOf(TimesheetShift.StaffCode) > -1 Then
+                    MergeDayWages(Days(DayNum).Rows(Days(DayNum).Rows.IndexOf(TimesheetShift.StaffCode)).TotalDayWage, DeptDayWages)
+                End If
+
                 For SplitNum = 0 To PaySplits.Count - 1
-                    ' Each split hands the same wage list again. A staff member with several
-                    ' timesheet shifts on one day ends with the wages worked out for the last
-                    ' shift processed.
+                    ' Each split hands the same wage list again. Wages from the staff member's
+                    ' earlier timesheet shifts that day are added in above, so several shifts
+                    ' on one day are summed.
                     Dim PayRow3 As clPays.clRow = Days(DayNum).Rows.AddIfNew(TimesheetShift.StaffCode, DeptDayWages)
 
                     PayAllow = PaySplits(SplitNum)
@@ -306,6 +310,23 @@ Partial Public Class clPays
         StaffCodeOrderFromRoster = _comodMain.Clone(SiteRoster.StaffCodeOrder)
 
 
+    End Sub
+
+    ''' <summary>
+    ''' Adds the earlier wages into DeptDayWages, summing entries with the same department.
+    ''' </summary>
+    Private Shared Sub MergeDayWages(ByVal EarlierWages As List(Of clDeptDayWage), ByVal DeptDayWages As List(Of clDeptDayWage))
+        For Each EarlierWage As clDeptDayWage In EarlierWages
+            Dim Matched As Boolean = False
+            For Each DeptWage As clDeptDayWage In DeptDayWages
+                If DeptWage.Department = EarlierWage.Department Then
+                    DeptWage.TotalDayWage += EarlierWage.TotalDayWage
+                    Matched = True
+                    Exit For
+                End If
+            Next
+            If Not Matched Then DeptDayWages.Add(New clDeptDayWage(EarlierWage.Department, EarlierWage.TotalDayWage))
+        Next
     End Sub
 
     ''' <summary>
