@@ -160,6 +160,8 @@ Public Class clPrint
 
         ' The page footer text width decides where the date and time box starts.
         StartXOffset = CInt(e.Graphics.MeasureString(PrintData.PageFooter, f).Width)
+        f.Dispose()
+        fi.Dispose()
         PageFooterHeight = PrintData.PageFooterHeight
 
         ' For example, a page 1000 wide at 80 percent gives 800 for the columns.
@@ -188,9 +190,10 @@ Public Class clPrint
         RowIndexOnPage = 0
 
         ' Page counters move only on single-wide pages and on the second half of a two-wide
-        ' section. Both halves share one section page number, which is why the first half shows
-        ' SectionPageNo + 1.
+        ' section. The first half raises the section page number for its own drawing and puts it
+        ' back at the end, so both halves share one section page number.
         If PrintData.Sections(SectionNo).TwoPagesWide AndAlso Not Page2of2 Then
+            SectionPageNo += 1
             e.HasMorePages = True
         Else
             PageNo += 1
@@ -217,6 +220,7 @@ Public Class clPrint
                             End If
                         Else
                             RowNo += RowsOnPage(False)
+                            e.HasMorePages = True
                             Return
                         End If
                     End If
@@ -235,7 +239,7 @@ Public Class clPrint
             If Page2of2 Then
                 ss = CStr(SectionPageNo) & StringTable.StringTable.GetMessageText(189192)
             Else
-                ss = CStr(SectionPageNo + 1) & StringTable.StringTable.GetMessageText(189206)
+                ss = CStr(SectionPageNo) & StringTable.StringTable.GetMessageText(189206)
             End If
         End If
 
@@ -493,7 +497,7 @@ Public Class clPrint
 
                     ' For example, with StartArea left at 200, EndArea left at 440 and both 80
                     ' wide, the span is 320. StartQuarter 1 moves the start to 220 and takes off
-                    ' 20, and EndQuarter 2 takes off another 40.
+                    ' 20, and EndQuarter 2 takes off another 20.
                     CentredWidth = EndArea.Left + EndArea.Width - StartArea.Left
 
                     If .StartQuarter > 0 Then
@@ -501,7 +505,7 @@ Public Class clPrint
                     End If
 
                     If .EndQuarter < 3 Then
-                        CentredWidth = CInt(CentredWidth - EndArea.Width / 4 * (4 - .EndQuarter))
+                        CentredWidth = CInt(CentredWidth - EndArea.Width / 4 * (3 - .EndQuarter))
                     End If
 
                     RectBox = New modPrint.PrintBox(CInt(StartArea.Left + StartArea.Width / 4 * .StartQuarter), StartArea.Top, CentredWidth, StartArea.Height, .ForeColour, .BackColour, clPrintData.enumBorders.NONE, clPrintData.enumBorders.NONE)
@@ -549,6 +553,7 @@ Public Class clPrint
         ' The first half of a two-wide section always asks for its second half.
         If PrintData.Sections(SectionNo).TwoPagesWide AndAlso Not Page2of2 Then
             e.HasMorePages = True
+            SectionPageNo -= 1
         ElseIf RowNo + RowIndexOnPage = CurrentSection.Rows.Count Then
             'section finished
             SectionNo += 1
