@@ -24,15 +24,15 @@ Namespace WelroDex
 
             ' A row with fewer cells than the sort column sorts before every row that has it, and
             ' two such short rows count as equal.
-            If Compare_x.Cells.Count < _ByColumnIndex Then
-                If Compare_y.Cells.Count < _ByColumnIndex Then
+            If Compare_x.Cells.Count <= _ByColumnIndex Then
+                If Compare_y.Cells.Count <= _ByColumnIndex Then
                     Return 0
                 Else
                     Return -1
                 End If
             End If
 
-            If Compare_y.Cells.Count < _ByColumnIndex Then
+            If Compare_y.Cells.Count <= _ByColumnIndex Then
                 Return 1
             End If
 
@@ -45,6 +45,16 @@ Namespace WelroDex
                     If _ThenByColumnIndex = -1 Then
                         Return 0
                     Else
+                        If Compare_x.Cells.Count <= _ThenByColumnIndex Then
+                            If Compare_y.Cells.Count <= _ThenByColumnIndex Then
+                                Return 0
+                            Else
+                                Return -1
+                            End If
+                        End If
+                        If Compare_y.Cells.Count <= _ThenByColumnIndex Then
+                            Return 1
+                        End If
                         Return String.Compare(Compare_x.Cells(_ThenByColumnIndex).Body.Text, Compare_y.Cells(_ThenByColumnIndex).Body.Text)
                     End If
                 Else
@@ -82,14 +92,14 @@ Namespace WelroDex
                         ' A secondary column in text mode is compared as text. The short-row rule
                         ' from the primary column applies to it as well.
                         If _TryConvertThenByToInt = False Then
-                            If Compare_x.Cells.Count < _ThenByColumnIndex Then
-                                If Compare_y.Cells.Count < _ThenByColumnIndex Then
+                            If Compare_x.Cells.Count <= _ThenByColumnIndex Then
+                                If Compare_y.Cells.Count <= _ThenByColumnIndex Then
                                     Return 0
                                 Else
                                     Return -1
                                 End If
                             End If
-                            If Compare_y.Cells.Count < _ThenByColumnIndex Then
+                            If Compare_y.Cells.Count <= _ThenByColumnIndex Then
                                 Return 1
                             End If
                             Return String.Compare(Compare_x.Cells(_ThenByColumnIndex).Body.Text, Compare_y.Cells(_ThenByColumnIndex).Body.Text)
@@ -954,6 +964,7 @@ Namespace WelroDex
             'Heading rows
             maxHeadingRow = section.HeadingRows.Count - 1
             For headingRowCntr = 0 To maxHeadingRow
+                txt = ""
                 If section.HeadingRows(headingRowCntr).Cells.Count > 0 Then
                     heading = section.HeadingRows(headingRowCntr).Cells(0)
                     ' A value that contains the cell separator (id 21468) is wrapped in the text
@@ -993,6 +1004,7 @@ Namespace WelroDex
             'Rows
             maxRowCntr = section.Rows.Count - 1
             For rowCntr = 0 To maxRowCntr
+                txt = ""
                 If section.Rows(rowCntr).Cells.Count > 0 Then
                     firstCol = section.Rows(rowCntr).Cells(0)
                     txt = If(firstCol.Body.Text.Contains(GetLiteralText(21468)), GetLiteralText(7064) & firstCol.Body.Text & GetLiteralText(7064), firstCol.Body.Text)
@@ -1054,7 +1066,9 @@ Namespace WelroDex
 
                 If .ShowDialog(Owner) = DialogResult.OK Then
                     sCopyToDirectory = .SelectedPath
+                    .Dispose()
                 Else
+                    .Dispose()
                     Successful = False
                     Return Successful
                 End If
