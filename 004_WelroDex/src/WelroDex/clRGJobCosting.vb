@@ -312,6 +312,7 @@ Public Class clRGJobCosting
             backFill = oSettings.backFillFromRoster AndAlso oSettings.includeIncompleteTimesheet
         End If
         Dim siteRosters As List(Of Core.Roster) = oSettings.data.Item(site).siteRosters
+        Dim rosterTimesheets As New List(Of Core.Timesheet)
 
         For Each roster As Core.Roster In siteRosters
             Dim rosterStartDate As Date = roster.StartDate
@@ -326,11 +327,11 @@ Public Class clRGJobCosting
                 ' In timesheet view the filled timesheet goes straight into the site's own
                 ' timesheet list. Backfilled entries therefore replace or extend siteTimesheets
                 ' held in the settings.
-                Dim targetTimesheets As List(Of Core.Timesheet) = If(oSettings.viewMode = eViewMode.Timesheet, allTimesheets, New List(Of Core.Timesheet))
+                Dim targetTimesheets As List(Of Core.Timesheet) = If(oSettings.viewMode = eViewMode.Timesheet, allTimesheets, rosterTimesheets)
                 FillFromRoster(targetTimesheets, allTimesheets, site, roster, rosterStartDate, rosterEndDate, backFill, readFromServer)
             End If
         Next
-        Return allTimesheets
+        Return If(oSettings.viewMode = eViewMode.Roster, rosterTimesheets, allTimesheets)
     End Function
 
     ''' <summary>
@@ -455,8 +456,8 @@ Public Class clRGJobCosting
                             If atSplit.TSColumns.Count > 0 Then
                                 sptSplitsMins = GetSplitForReport(atSplit, payGroup, allocationPointIDs)
                                 For idxTsCol As Integer = 0 To atSplit.TSColumns.Count - 1
-                                    If idxTsCol < payGroup.Columns.Count Then
-                                        idxColumn = atSplit.TSColumns.Keys(idxTsCol)
+                                    idxColumn = atSplit.TSColumns.Keys(idxTsCol)
+                                    If idxColumn < payGroup.Columns.Count Then
                                         SplitsDataFill(dt, site, oSettings.data.Item(site).siteNames, staffCode, False, idxColumn, staffListItem, periodStartDate, dayDate,
                                                        payGroup, atSplit, departments, allocationPointIDs, bds2, sptSplitsMins)
                                     End If
@@ -522,9 +523,10 @@ Public Class clRGJobCosting
                                 ' by it.
                                 adjustmentSplit.TSColumns = New Core.APIDictionaryList(Of Integer, Core.Timesheet.Column)
                                 Dim col As New Core.Timesheet.Column
-                                ' The adjustment is scaled by 1000 to fit a Times1000 field, so
-                                ' 1.5 becomes 1500. CLng rounds any fraction left after scaling.
-                                col.MinsNoSpanTimes1000 = CLng(adjustment.Adjust * 1000)
+                                ' The adjustment is in hours. It is turned into minutes and scaled
+                                ' by 1000 to fit a Times1000 field, so 1.5 becomes 90000. CLng
+                                ' rounds any fraction left after scaling.
+                                col.MinsNoSpanTimes1000 = CLng(adjustment.Adjust * 60 * 1000)
                                 adjustmentSplit.TSColumns.Item(adjustment.Index) = col
                                 ' Adjustments use the timesheet start date as both dates and "-"
                                 ' as the day text. They therefore never merge with a daily row for
@@ -620,7 +622,7 @@ Public Class clRGJobCosting
         If oSettings.inclideNonTerminatedStaff Then
             includeShift = includeShift AndAlso
                 (staffListItem.TerminationDate.Set = False OrElse
-                              modAPIStaffListItem.WasTerminatedBefore(staffListItem, periodStartDate))
+                              Not modAPIStaffListItem.WasTerminatedBefore(staffListItem, periodStartDate))
         End If
 
         ' An empty selection means no staff filter. Otherwise the site must be listed, and its
@@ -629,6 +631,10 @@ Public Class clRGJobCosting
             includeShift = includeShift AndAlso
                 allowedStaff.ContainsKey(site) AndAlso
                 allowedStaff.Item(site).Contains(staffFullName)
+        End If
+
+        If staffListItem.HideOnReports Then
+            includeShift = False
         End If
 
         Return includeShift
@@ -1357,7 +1363,7 @@ Public Class clRGJobCosting
                                                                 End If
                                                             End If
                                                             If includeColumn Then
-                                                                If Not (oSettings.showPaidValues AndAlso (oSettings.data.Item(site).canSeeAdminFinancials OrElse Not staffListItem.HideFromNonAdminUsers)) Then
+                                                                If Not (oSettings.showPaidValues AndAlso oSettings.data.Item(site).canSeeFinancials AndAlso (oSettings.data.Item(site).canSeeAdminFinancials OrElse Not staffListItem.HideFromNonAdminUsers)) Then
                                                                     rateBO = 0
                                                                 End If
                                                                 DataRowDTAdd(dt, oSettings.data.Item(site).siteNames, staffName, jobNumber, roleCode, periodStartDate, Format(dayDate, "dddd"), dayDate,
