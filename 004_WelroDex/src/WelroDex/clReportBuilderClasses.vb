@@ -68,7 +68,7 @@ Partial Public Class clReportBuilderClasses
         Public ObjectSchema As DataTable
         Private Function FindSite(SiteCode As String) As clGarviDexSettings.clSite
             If _comodFiles.GarviDex.Sites.Count > 0 Then
-                For x As Integer = 1 To _comodFiles.GarviDex.Sites.Count - 1
+                For x As Integer = 0 To _comodFiles.GarviDex.Sites.Count - 1
                     Dim aSite As clGarviDexSettings.clSite = _comodFiles.GarviDex.Sites(x)
                     If SiteCode = aSite.SiteName Then
                         Return aSite
@@ -188,6 +188,7 @@ Partial Public Class clReportBuilderClasses
                 ' ShowDialog blocks here, so the schema below is not built until the user closes
                 ' the preview.
                 DSSH.ShowDialog()
+                DSSH.Dispose()
                 '
                 '           LOAD OBJECT SCHEMA
                 '
@@ -215,6 +216,7 @@ Partial Public Class clReportBuilderClasses
 
                 Next
                 ObSch.ShowDialog()
+                ObSch.Dispose()
                 ' For clStaffExt the schema is read from the third table by position, not by name,
                 ' so the table order from MakeDTFromObject matters.
                 LoadObjectSchema(SourceData.Tables(2), SourceObject, Description)
@@ -326,7 +328,7 @@ Partial Public Class clReportBuilderClasses
             Dim TStr As String = AnySiteCode
 
             If _comodFiles.GarviDex.Sites.Count > 0 Then
-                For x As Integer = 1 To _comodFiles.GarviDex.Sites.Count - 1
+                For x As Integer = 0 To _comodFiles.GarviDex.Sites.Count - 1
                     Dim aSite As clGarviDexSettings.clSite = _comodFiles.GarviDex.Sites(x)
                     ' An empty site code selects the first site the loop checks. A code that
                     ' matches no site is kept as given.
