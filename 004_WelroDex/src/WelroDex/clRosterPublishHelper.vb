@@ -50,9 +50,12 @@ Public Class clRosterPublishHelper
                 Dim sc As String = rw("staffcode")
                 Dim rosterstart As Date = rw("rosterstart")
                 Dim rosterstartOnlyDate As DateTime = rw("rosterstart")
-                ' Keys on the date part only, so rows for the same roster with different start
-                ' times share one entry.
+                ' Keeps the date part only.
                 rosterstartOnlyDate = rosterstartOnlyDate.Date
+                ' Entries are keyed on the shift day's date, so each day of a roster keeps its own
+                ' entry.
+                Dim shiftOnlyDate As DateTime = rw("StartDate")
+                shiftOnlyDate = shiftOnlyDate.Date
                 Dim rowJson As String = rw("ShiftInfo")
                 Dim leaveshift = modSportal_SharedClasses.YNToBool(rw("LeaveShift"))
                 Dim payLv = modSportal_SharedClasses.YNToBool(rw("payLeaveShift"))
@@ -76,11 +79,10 @@ Public Class clRosterPublishHelper
                         rtn(sc).Add(StaffCode, New SortedList(Of DateTime, OldNewSplits))
                     End If
 
-                    If Not rtn(sc)(StaffCode).ContainsKey(rosterstartOnlyDate) Then
-                        rtn(sc)(StaffCode).Add(rosterstartOnlyDate, New OldNewSplits)
+                    ' Rows come newest first, so the first row for a day is kept.
+                    If Not rtn(sc)(StaffCode).ContainsKey(shiftOnlyDate) Then
+                        rtn(sc)(StaffCode).Add(shiftOnlyDate, ccs)
                     End If
-
-                    rtn(sc)(StaffCode)(rosterstartOnlyDate) = ccs
                 End If
 
 
@@ -354,7 +356,7 @@ Public Class clRosterPublishHelper
                         .RosterStart = CDate(StartDate.ToString("yyyy-MM-dd"))
                         .RosterEnd = CDate(EndDate.ToString("yyyy-MM-dd"))
                         ' The entry for the date is created even when no original splits are
-                        ' added. The second loop then decides whether it stays.
+                        ' added. Entries with no difference are dropped after the second loop.
                         If PreviousPublishedRoster IsNot Nothing AndAlso IncludeOrig Then
                             For k = 0 To org(StaffCode)(ShiftDate).Count - 1
                                 Dim sp As Core.Roster.Split = org(StaffCode)(ShiftDate)(k)
@@ -416,6 +418,19 @@ Public Class clRosterPublishHelper
                         End If
                     End With
                 Next
+            End If
+        Next
+
+        ' Drops entries the second loop never visited when their splits match.
+        For i = ChangedShifts.Count - 1 To 0 Step -1
+            Dim StaffCode As String = ChangedShifts.Keys(i)
+            For j = ChangedShifts(StaffCode).Count - 1 To 0 Step -1
+                If Not ChangedShifts(StaffCode).Values(j).SplitsDifferent Then
+                    ChangedShifts(StaffCode).RemoveAt(j)
+                End If
+            Next
+            If ChangedShifts(StaffCode).Count = 0 Then
+                ChangedShifts.RemoveAt(i)
             End If
         Next
 
