@@ -167,6 +167,7 @@ Public Class clRosterSales
         ' share of 10 across 4 departments gives 2.5 each.
         If SiteSettings.SiteLevelSalesByDepartment AndAlso DepartmentNames.Count > 0 Then
             Divider /= DepartmentNames.Count
+            Temp /= DepartmentNames.Count
         End If
 
         Dim UseCustomisedAward As ObsaTo.Core.CustomisedAward = UseCustomisedAwardFromTimesheetOrServer(mUseSub, CustomisedAwardBatches.Items("").CustomisedAward)
@@ -231,6 +232,7 @@ Public Class clRosterSales
 
         If SiteSettings.SiteLevelSalesByDepartment AndAlso mUseCostCentres.Count > 0 Then
             Divider /= mUseCostCentres.Count
+            Temp /= mUseCostCentres.Count
         End If
 
         Dim mEndOfRoster As Integer = IIf(GarviDex.FortnightlyRoster, 13, 6)
