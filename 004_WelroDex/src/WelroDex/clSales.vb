@@ -161,6 +161,7 @@ Public Class clSales
 
         ' The flag passed is the inverse of UseSales. The desktop path is also handed to the call.
         d.GetSalesData(GlobalSettings.POSInterfaceSettings.Credentials.Username, GlobalSettings.POSInterfaceSettings.Credentials.Password, GlobalSettings.POSInterfaceSettings.StoreID, Not SiteSettings.UseSales, CurrentDate, daysIndex, rtVals, CType(My.Computer.FileSystem.SpecialDirectories.Desktop, String), ErrorMessage)
+        If ErrorMessage <> "" Then Throw New Exception(ErrorMessage)
 
 
         Return rtVals
@@ -176,6 +177,7 @@ Public Class clSales
         Dim Password As String = GlobalSettings.POSInterfaceSettings.Credentials.Password
 
         h.GetSalesData(Cloud.Session.modSession.Username, Username, Password, GlobalSettings.POSInterfaceSettings.StoreID, Not SiteSettings.UseSales, CurrentDate, daysIndex, rtVals, ErrorMessage)
+        If ErrorMessage <> "" Then Throw New Exception(ErrorMessage)
 
         Return rtVals
     End Function
@@ -388,7 +390,7 @@ Public Class clSales
             For counter As Integer = 0 To daysIndex
                 cmdSql = New SqlClient.SqlDataAdapter("SELECT *" & vbCrLf & _
                     "FROM [ZCOMPOSDB].[dbo].[a_PosSalesAggregates]" & vbCrLf & _
-                    "WHERE [DateOfSale] >= '" & currentDate.AddDays(counter).Date.ToString("d") & "' And [DateOfSale] < '" & currentDate.AddDays(counter + 1).Date.ToString("d") & "' And [CashierCode] ='Total' And Salesgroup = 'Totals'" & vbCrLf, sqlConn)
+                    "WHERE [DateOfSale] >= '" & currentDate.AddDays(counter).Date.ToString("yyyyMMdd") & "' And [DateOfSale] < '" & currentDate.AddDays(counter + 1).Date.ToString("yyyyMMdd") & "' And [CashierCode] ='Total' And Salesgroup = 'Totals'" & vbCrLf, sqlConn)
 
                 dsGetSales = New DataSet
                 Try
@@ -681,7 +683,7 @@ Public Class clSales
             eDate = CDate(eDate).AddDays(1).ToString("d")
 
             'Get total Department sales
-            Dim strSql As String = "Exec Insight_Sales_Report " & "'" & sDate & "'" & "," & "'" & eDate & "'"
+            Dim strSql As String = "Exec Insight_Sales_Report " & "'" & CDate(sDate).ToString("yyyyMMdd") & "'" & "," & "'" & CDate(eDate).ToString("yyyyMMdd") & "'"
 
             Dim tdates As New List(Of Date)
             For dayCounter As Integer = 0 To daysIndex
@@ -803,7 +805,7 @@ Public Class clSales
     End Function
 
     ''' <summary>
-    ''' Any failure is swallowed, so days not read stay 0.
+    ''' A failed read reaches the caller. A day whose value cannot be read stays 0.
     ''' </summary>
     Public Function LoadSalesFromBridaToAPI(currentDate As Date, daysIndex As Integer) As Double()
         Dim OurSales As Double()
@@ -830,6 +832,7 @@ Public Class clSales
             Next
 
         Catch ex As Exception
+            Throw
         End Try
 
         Return OurSales
