@@ -65,7 +65,7 @@ Public Class clSkinC1PrintPreviewDialog
                             ' The toolbar is hidden only when none of its items is still visible,
                             ' so a toolbar that keeps any button stays shown.
                             For Each itm As Object In FromItem.Owner.Items
-                                If itm.Visible Then
+                                If itm.Available Then
                                     HasVisible = True
                                     Exit For
                                 End If
@@ -78,8 +78,8 @@ Public Class clSkinC1PrintPreviewDialog
 
                 If TypeOf (FromItem) Is ToolStripButton Then
                     Try
-                        If CBool(Not FromItem.Name.ToString.StartsWith("PAGE") Or FromItem.Name.IndexOf("PAGE")) And Not FromItem.Name.IndexOf("ZOOM") Then
-                            FromItem.AccessibleName = FromItem.Image
+                        If Not FromItem.Name.ToString.StartsWith("PAGE") AndAlso FromItem.Name.IndexOf("ZOOM") < 0 Then
+                            FromItem.AccessibleName = FromItem.Text
                         End If
                     Catch ex As Exception
 
