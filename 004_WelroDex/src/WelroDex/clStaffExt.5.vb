@@ -180,7 +180,7 @@ Namespace WelroDex
                         ' Only the first contact in the list is exposed. The fallbacks return a
                         ' new instance that is not stored, so changes to it persist only when
                         ' passed back through the setter.
-                        If Items(Index).ContactInfo.Count > 0 Then Return Items(Index).ContactInfo(0)
+                        If Items(Index).ContactInfo IsNot Nothing AndAlso Items(Index).ContactInfo.Count > 0 Then Return Items(Index).ContactInfo(0)
                         Return New ContactInfo()
                     End If
                 Next
