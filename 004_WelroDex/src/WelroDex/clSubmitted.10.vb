@@ -381,7 +381,6 @@ Partial Public Class clSubmitted
                 If ClockTime1 IsNot Nothing Then
                     Dim Ent As Integer = ClockTime1.Days(DayIndex).Entries.IndexOf(rowUse.StaffCode)
                     If Ent >= 0 Then
-                        Dim ClockedRole As String = ClockTime1.Days(DayIndex).Entries(Ent).ClockTimes(0).ClockedIntoRole
                         HasClockTimes = ClockTime1.Days(DayIndex).Entries(Ent).ClockTimes.Count > 0
                         If HasClockTimes Then
                             UseEndTimeClock = ClockTime1.Days(DayIndex).Entries(Ent).ClockTimes(ClockTime1.Days(DayIndex).Entries(Ent).ClockTimes.Count - 1)
@@ -401,7 +400,6 @@ Partial Public Class clSubmitted
                 If ClockTime2 IsNot Nothing Then
                     Dim Ent As Integer = ClockTime2.Days(DayIndex - 7).Entries.IndexOf(rowUse.StaffCode)
                     If Ent >= 0 Then
-                        Dim ClockedRole As String = ClockTime2.Days(DayIndex - 7).Entries(Ent).ClockTimes(0).ClockedIntoRole
                         HasClockTimes = ClockTime2.Days(DayIndex - 7).Entries(Ent).ClockTimes.Count > 0
 
                         If HasClockTimes Then
