@@ -75,7 +75,7 @@ Namespace WelroDex
                 ' Other sites' holidays are read only by a payroll bureau that lets staff work at
                 ' several stores.
                 If _comodFiles.GarviDex.ThisLocationIsPayrollBureau AndAlso _comodFiles.GarviDex.AllowAssigningStaffToMultipleStores Then
-                    If CountStrings(ReallocatedSiteCodes) = 0 Then
+                    If CountRows(Rows) > 0 Then
                         'Collect the sites that shifts were reallocated from
                         For ScanRow = 0 To CountRows(Rows) - 1
                             For ScanDay = 0 To Rows(ScanRow).Days.Count - 1
