@@ -156,17 +156,17 @@ Partial Public Class clSubmitted
                                 If Calc.Cols.Contains(Columns(ci).Name) Then
                                 ElseIf Calc.Cols2.Contains(Columns(ci).Name) Then
                                 Else
-                                    For ti As Integer = 0 To Rows(RowIndex).Days(di).PaidSplits(si).SplitColumnMinutes(ci).rawSpans.Count - 1
-                                        Dim SplitCol As clTSCol = Rows(RowIndex).Days(di).PaidSplits(si).SplitColumnMinutes(ci)
-                                        Dim Multiplier As Single = ResolveColumnMultiplier(Columns(ci), siteCustomisedAward)
-                                        ' Each value becomes value / M * (M - 1). With M = 1.25,
-                                        ' 125 becomes 25, so only the part above the ordinary rate
-                                        ' remains. With M = 1, the value becomes zero.
-                                        SplitCol.rawBeforeBonus = SplitCol.rawBeforeBonus / Multiplier * (Multiplier - 1.0F)
-                                        SplitCol.rawBonus = SplitCol.rawBonus / Multiplier * (Multiplier - 1.0F)
-                                        SplitCol.rawMinsNoSpan = SplitCol.rawMinsNoSpan / Multiplier * (Multiplier - 1.0F)
-                                        SplitCol.rawMinutes = SplitCol.rawMinutes / Multiplier * (Multiplier - 1.0F)
-                                    Next
+                                    Dim SplitCol As clTSCol = Rows(RowIndex).Days(di).PaidSplits(si).SplitColumnMinutes(ci)
+                                    Dim Multiplier As Single = ResolveColumnMultiplier(Columns(ci), siteCustomisedAward)
+                                    ' A column with M = 0 is left as it is, as 0 / 0 would give NaN.
+                                    If Multiplier = 0 Then Continue For
+                                    ' Each value becomes value / M * (M - 1). With M = 1.25,
+                                    ' 125 becomes 25, so only the part above the ordinary rate
+                                    ' remains. With M = 1, the value becomes zero.
+                                    SplitCol.rawBeforeBonus = SplitCol.rawBeforeBonus / Multiplier * (Multiplier - 1.0F)
+                                    SplitCol.rawBonus = SplitCol.rawBonus / Multiplier * (Multiplier - 1.0F)
+                                    SplitCol.rawMinsNoSpan = SplitCol.rawMinsNoSpan / Multiplier * (Multiplier - 1.0F)
+                                    SplitCol.rawMinutes = SplitCol.rawMinutes / Multiplier * (Multiplier - 1.0F)
                                 End If
                             Next
                         End If
