@@ -48,7 +48,7 @@ Partial Public Class clSubmitted
                     HourIndex += 1
                     SegmentStartTime = New clTime(HourIndex * _splitMinutes)
                 Loop
-                If SegmentStartTime > EndTime Then
+                If SegmentStartTime >= EndTime Then
                     BracketCosts(HourIndex - 1).Add(StaffCode, PayGroup, EntireCost, Department)
                     Exit Sub
                 End If
