@@ -91,7 +91,7 @@ Partial Public Class clSubmitted
                     If DayIndex <> -1 Then
                         mDayIndex = DayIndex
                     End If
-                    mTotalColumnMinutes += Math.Round(Days(mDayIndex).GetSplitColumnMinutes(ColumnIndex, ""), 2)
+                    mTotalColumnMinutes += Math.Round(Days(mDayIndex).GetSplitColumnMinutes(ColumnIndex, Department), 2)
                     If DayIndex <> -1 Then Exit While
                     mDayIndex += 1
                 End While
@@ -164,8 +164,8 @@ Partial Public Class clSubmitted
                     For j = 0 To Columns.Count - 1
                         ' Only manual columns carry minutes outside the span. Both splits are
                         ' padded with empty columns so index j exists before the minutes are
-                        ' added. Nothing is added when the earlier split has no columns at all.
-                        If Columns(j).IsManual AndAlso mMergedSplits(i - 1).rawTSColumns.Count > 0 Then
+                        ' added. Nothing is added when neither split has any columns.
+                        If Columns(j).IsManual AndAlso (mMergedSplits(i - 1).rawTSColumns.Count > 0 OrElse mMergedSplits(i).rawTSColumns.Count > 0) Then
                             While j >= mMergedSplits(i - 1).rawTSColumns.Count
                                 mMergedSplits(i - 1).rawTSColumns.Add(New clTSCol)
                             End While
@@ -198,7 +198,7 @@ Partial Public Class clSubmitted
                 If mMergedSplits(i).Span.StartTime = mMergedSplits(i - 1).Span.EndTime AndAlso mMergedSplits(i).Department = mMergedSplits(i - 1).Department AndAlso mMergedSplits(i).RoleType = mMergedSplits(i - 1).RoleType Then
                     mMergedSplits(i - 1).Span.EndTime = New clTime(mMergedSplits(i).Span.EndTime)
                     For j = 0 To Columns.Count - 1
-                        If Columns(j).IsManual AndAlso mMergedSplits(i - 1).rawTSColumns.Count > 0 Then
+                        If Columns(j).IsManual AndAlso (mMergedSplits(i - 1).rawTSColumns.Count > 0 OrElse mMergedSplits(i).rawTSColumns.Count > 0) Then
                             While j >= mMergedSplits(i - 1).rawTSColumns.Count
                                 mMergedSplits(i - 1).rawTSColumns.Add(New clTSCol)
                             End While
@@ -230,7 +230,7 @@ Partial Public Class clSubmitted
                 If mMergedSplits(i).Span.StartTime = mMergedSplits(i - 1).Span.EndTime AndAlso mMergedSplits(i).Department = mMergedSplits(i - 1).Department AndAlso mMergedSplits(i).RoleType = mMergedSplits(i - 1).RoleType AndAlso mMergedSplits(i).AllowanceName = mMergedSplits(i - 1).AllowanceName Then
                     mMergedSplits(i - 1).Span.EndTime = New clTime(mMergedSplits(i).Span.EndTime)
                     For j = 0 To Columns.Count - 1
-                        If Columns(j).IsManual AndAlso mMergedSplits(i - 1).rawTSColumns.Count > 0 Then
+                        If Columns(j).IsManual AndAlso (mMergedSplits(i - 1).rawTSColumns.Count > 0 OrElse mMergedSplits(i).rawTSColumns.Count > 0) Then
                             While j >= mMergedSplits(i - 1).rawTSColumns.Count
                                 mMergedSplits(i - 1).rawTSColumns.Add(New clTSCol)
                             End While
@@ -276,7 +276,7 @@ Partial Public Class clSubmitted
                 ' A lone split whose role is not included falls through to 0, as does an empty
                 ' day.
                 If PaidSplits.Count = 1 Then
-                    If PaidSplits(0).RoleType = "" OrElse RolesToInclude.Contains(PaidSplits(0).RoleType) Then
+                    If PaidSplits(0).RoleType = "" OrElse RolesToInclude.Count = 0 OrElse RolesToInclude.Contains(PaidSplits(0).RoleType) Then
                         Return PaidSplits(0).Span.Minutes
                     End If
                 ElseIf PaidSplits.Count > 1 Then
@@ -289,9 +289,9 @@ Partial Public Class clSubmitted
 
                     For i = 0 To PaidSplits.Count - 1
                         Dim mSplit As clPaidSplit = PaidSplits(i)
-                        ' A split with no role always counts; others count only when their role is
-                        ' listed.
-                        If mSplit.RoleType = "" OrElse RolesToInclude.Contains(mSplit.RoleType) Then
+                        ' A split with no role always counts; others count when their role is
+                        ' listed or the list is empty.
+                        If mSplit.RoleType = "" OrElse RolesToInclude.Count = 0 OrElse RolesToInclude.Contains(mSplit.RoleType) Then
                             ' Only an exact match of start to previous end continues a run. For
                             ' example, 09:00-12:00, 12:00-15:00 and 16:00-18:00 give 360, not 480.
                             If mSplit.Span.StartTime = lastEndTime Then
