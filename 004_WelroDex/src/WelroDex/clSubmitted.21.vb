@@ -60,10 +60,10 @@ Partial Public Class clSubmitted
                     If shf.EntireShift.StartTime + 1440 > StartsAfter Then
                         ' The whole shift, from its start to its end, becomes overtime, and no
                         ' midnight wrap is applied.
-                        OTMinutes = MarkSplitsOTBetween(ActuallyDoMarking, shf.EntireShift.StartTime, shf.EntireShift.EndTime, SplitsToProcess, False, False)
+                        OTMinutes = If(ActuallyDoMarking, OTMinutes, 0) + MarkSplitsOTBetween(ActuallyDoMarking, shf.EntireShift.StartTime, shf.EntireShift.EndTime, SplitsToProcess, False, False)
                     End If
                 ElseIf shf.EntireShift.StartTime > StartsAfter Then
-                    OTMinutes = MarkSplitsOTBetween(ActuallyDoMarking, shf.EntireShift.StartTime, shf.EntireShift.EndTime, SplitsToProcess, False, False)
+                    OTMinutes = If(ActuallyDoMarking, OTMinutes, 0) + MarkSplitsOTBetween(ActuallyDoMarking, shf.EntireShift.StartTime, shf.EntireShift.EndTime, SplitsToProcess, False, False)
                 End If
             End If
 
@@ -115,7 +115,7 @@ Partial Public Class clSubmitted
             ' Each regular split longer than the limit has its tail marked as overtime. For
             ' example, a 300-minute split with a limit of 240 gets its last 60 minutes flagged.
             If AfterMinutesNoBreak > 0 Then
-                For i As Integer = 0 To PaidSplits.Count - 1
+                For i As Integer = PaidSplits.Count - 1 To 0 Step -1
                     If Not PaidSplits(i).IsOT Then
                         Dim ExtraMins As Integer = PaidSplits(i).Span.Minutes - AfterMinutesNoBreak
                         If ExtraMins > 0 Then
@@ -265,8 +265,8 @@ Partial Public Class clSubmitted
                                 End If
                             Else
                                 Dim ThisDayMins As Integer = CurSplit.Span.OverlapMinutes(New clPeriod(StartTime, EndTime))
-                                If NextDayMins > 0 Then
-                                    ThisDayMins -= NextDayMins
+                                If NextDayMins > 0 AndAlso IsTimeGreaterThan(EndTime, New clTime(1440)) Then
+                                    ThisDayMins -= CurSplit.Span.OverlapMinutes(New clPeriod(New clTime(1440), EndTime))
                                 End If
                                 If ThisDayMins > 0 Then
                                     ' Overtime starts at the later of the window start and the
