@@ -135,8 +135,7 @@ Namespace WelroDex
 
                 GetWage = 0.0!
 
-                ' Any exception ends the loop and the sum reached so far is returned, with no
-                ' error raised.
+                ' Any exception ends the loop and is raised to the caller.
                 Try
                     For pcn = 0 To rawTSColumns.Count - 1
                         ' Columns beyond subColumns have no setting to check, so they add nothing.
@@ -147,7 +146,7 @@ Namespace WelroDex
                         End If
                     Next
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             End Function
