@@ -123,7 +123,7 @@ Partial Public Class clSubmitted
             APIAccruals.Add(New clSubmitted.clAPIAccrual(CSng(Format(accrual.Minutes, StringTable.StringTable.GetMessageText(4932))),
                 New Date(tsEndDate.Year, tsEndDate.Month, tsEndDate.Day, Now.Hour, Now.Minute, Now.Second),
                 StringTable.StringTable.GetMessageText(210230)))
-          ElseIf NZaccrueDate.AddYears(1).Date < tsEndDate AndAlso NZaccrueDate2.Date >= tsStartDate.Date AndAlso NZaccrueDate2.Date <= tsEndDate.Date Then
+          ElseIf NZaccrueDate.AddYears(1).Date <= tsEndDate.Date AndAlso NZaccrueDate2.Date >= tsStartDate.Date AndAlso NZaccrueDate2.Date <= tsEndDate.Date Then
             APIAccruals.Add(New clSubmitted.clAPIAccrual(CSng(Format(accrual.Minutes, StringTable.StringTable.GetMessageText(4932))),
                 New Date(tsEndDate.Year, tsEndDate.Month, tsEndDate.Day, Now.Hour, Now.Minute, Now.Second),
                 StringTable.StringTable.GetMessageText(210286)))
@@ -131,9 +131,11 @@ Partial Public Class clSubmitted
         End If
       Case enmAccrualBasis.top_up_days_each_year_worked
         If staffStartDateSet Then
-          APIAccruals.Add(New clSubmitted.clAPIAccrual(CSng(Format(accrual.Minutes, StringTable.StringTable.GetMessageText(4932))),
+          If staffStartDate.Date >= tsStartDate.Date AndAlso staffStartDate.Date <= tsEndDate.Date Then
+            APIAccruals.Add(New clSubmitted.clAPIAccrual(CSng(Format(accrual.Minutes, StringTable.StringTable.GetMessageText(4932))),
                 New Date(staffStartDate.Year, staffStartDate.Month, staffStartDate.Day, Now.Hour, Now.Minute, Now.Second),
                 StringTable.StringTable.GetMessageText(210350)))
+          End If
           Dim startDate As Date = staffStartDate.Date
           ' Steps one year at a time from the start date and adds an accrual only for
           ' anniversaries inside the period. AddYears from 29 Feb gives 28 Feb, and later steps
@@ -153,7 +155,7 @@ Partial Public Class clSubmitted
         ' added.
         If staffStartDateSet AndAlso staffState <> 0 AndAlso staffAvgWeeklyHrs > 0 Then
           Dim staffStartDateDate As Date = staffStartDate.Date
-          If AnniversaryReachedInPeriod(staffStartDateDate, tsStartDate, tsEndDate) Then
+          If staffStartDateDate.AddYears(1) <= tsEndDate.Date AndAlso AnniversaryReachedInPeriod(staffStartDateDate, tsStartDate, tsEndDate) Then
             ' Weeks are converted to minutes. Example: 4 weeks at 38 hours a week gives 4 * 38 *
             ' 60 = 9120.
             APIAccruals.Add(New clSubmitted.clAPIAccrual(CSng(Format(accrual.StateWeeks(staffState) * staffAvgWeeklyHrs * 60, StringTable.StringTable.GetMessageText(4932))),
