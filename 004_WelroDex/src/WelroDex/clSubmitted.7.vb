@@ -84,6 +84,7 @@ Partial Public Class clSubmitted
                     Role = ""
                     Department = ""
                     Dim CurrentSplit As clRoster.clSplit = Clone(SubmittedRosterDay_StaffRow.Splits(SplitIndex))
+                    Dim Replaced As Boolean = False
 
                     'leave is kept as rostered
                     If LeaveRoles.Contains(SplitRole) Then
@@ -165,6 +166,12 @@ Partial Public Class clSubmitted
                                         NewSplit.RoleType = Role
                                     End If
 
+                                    If Limit Then
+                                        NewSplit.Span.StartTime = If(ClockinTime > SplitStart, Clone(ClockinTime), Clone(SplitStart))
+                                        NewSplit.Span.EndTime = If(LastClockTime < SplitEnd, Clone(LastClockTime), Clone(SplitEnd))
+                                        Replaced = True
+                                    End If
+
                                     'keep the rostered part before the clock in
                                     If Not Limit AndAlso ClockinTime > SplitStart AndAlso SplitStart < LastClockTime Then
                                         Dim BeforeSplit As clRoster.clSplit = Clone(CurrentSplit)
@@ -229,7 +236,7 @@ Partial Public Class clSubmitted
                     Next
 
                     'add what is left of the rostered split
-                    If (CurrentSplit.Span.EndTime - CurrentSplit.Span.StartTime) > 0 Then
+                    If Not Replaced AndAlso (CurrentSplit.Span.EndTime - CurrentSplit.Span.StartTime) > 0 Then
                         ' The remainder is added only when it has positive length and does not
                         ' match the last split's span.
                         Dim LastSplit As clRoster.clSplit = If(Splits.Count > 0, Splits(Splits.Count - 1), Nothing)
