@@ -265,9 +265,9 @@ Partial Public Class clSubmitted
                 If Overlap > 0 Then
                     If Overlap = NonRosteredParts(i).Span.Minutes Then
                         NonRosteredParts.RemoveAt(i)
-                    ElseIf NonRosteredParts(i).Span.StartTime = RosterSplits(iRoster).Span.StartTime Then
+                    ElseIf NonRosteredParts(i).Span.StartTime >= RosterSplits(iRoster).Span.StartTime Then
                         NonRosteredParts(i).Span.StartTime += Overlap
-                    ElseIf NonRosteredParts(i).Span.EndTime = RosterSplits(iRoster).Span.EndTime Then
+                    ElseIf NonRosteredParts(i).Span.EndTime <= RosterSplits(iRoster).Span.EndTime Then
                         NonRosteredParts(i).Span.EndTime -= Overlap
                     Else
                         Dim AddSplit = New clPaidSplit
