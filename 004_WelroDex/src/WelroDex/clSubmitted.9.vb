@@ -176,10 +176,10 @@ Partial Public Class clSubmitted
 
                             For XX As Integer = 0 To Columns.Count - 1
                                 If Columns.Item(XX).IsManual Then
-                                    ' Manual minutes are only carried when the earlier split
+                                    ' Manual minutes are only carried when either split
                                     ' already has columns. Both lists are padded so index XX
                                     ' exists before adding.
-                                    If .PaidSplits(S - 1).rawTSColumns.Count > 0 Then
+                                    If .PaidSplits(S - 1).rawTSColumns.Count > 0 OrElse .PaidSplits(S).rawTSColumns.Count > 0 Then
                                         Do While XX >= .PaidSplits(S - 1).rawTSColumns.Count
                                             .PaidSplits(S - 1).rawTSColumns.Add(New clTSCol)
                                         Loop
