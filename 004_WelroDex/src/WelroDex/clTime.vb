@@ -184,8 +184,12 @@ Namespace WelroDex
         Select Case Value
             Case Is <= -36
                 ReturnString = Format(48 + miHour, "00") & Minutes & Midday
+            Case -24
+                ReturnString = "12" & Minutes & TimeType
             Case Is <= -24
                 ReturnString = Format(36 + miHour, "00") & Minutes & Midday
+            Case Is <= -13
+                ReturnString = Format(24 + miHour, "00") & Minutes & TimeType
             Case Is <= -12
                 ReturnString = Format(24 + miHour, "00") & Minutes & Midday
             Case Is < 0
