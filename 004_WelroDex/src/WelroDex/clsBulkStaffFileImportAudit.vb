@@ -94,8 +94,8 @@ Public Class clsBulkStaffFileImportAudit
 
     ''' <summary>
     ''' The zip goes to the older storage first, and any failure there is ignored. Only the second
-    ''' upload decides the result. Any exception reaches Return True, so False comes back only when
-    ''' the second upload reports an error.
+    ''' upload decides the result. An exception, or an error reported by the second upload, returns
+    ''' False.
     ''' </summary>
     Public Function UpLoadFile() As Boolean
         Try
@@ -110,8 +110,8 @@ Public Class clsBulkStaffFileImportAudit
             Dim m = New With {.updatingData = Not WelroDex.Cloud.Session.modSession.DisableChangesToDataOnServer,
                               .IsBridato = _comodFiles.Access.IsSystemEngineer,
                               .UserName = _comodFiles.Access.UserName,
-                              .StartedDate = ProcessStarted.ToString("yyyy-MM-dd hh:mm:ss"),
-                              .FinishedDate = ProcessFinished.ToString("yyyy-MM-dd hh:mm:ss"),
+                              .StartedDate = ProcessStarted.ToString("yyyy-MM-dd HH:mm:ss"),
+                              .FinishedDate = ProcessFinished.ToString("yyyy-MM-dd HH:mm:ss"),
                               .access = _comodFiles.Access}
             zip.Password = "<ZIP_PASSWORD>"
 
@@ -148,7 +148,8 @@ Public Class clsBulkStaffFileImportAudit
             End If
 
         Catch ex As Exception
-            ' ignore errors
+            ' any failure while building or uploading the zip fails the call
+            Return False
         End Try
 
         Return True
