@@ -153,6 +153,7 @@ Partial Public Class clsEmailSend
     Public Function BuildEmailMessage() As System.Net.Mail.MailMessage
         Dim mailMsg As MailMessage
         Dim fromAddress As String
+        Dim body As String = emailBody
 
         mailMsg = New MailMessage With {
                 .Subject = subject
@@ -207,9 +208,8 @@ Partial Public Class clsEmailSend
                 debugEmailAddForSend = StringTable.StringTable.GetMessageText(12578)
             End If
             mailMsg.To.Add(debugEmailAddForSend)
-            ' emailBody is changed in place, so building the message again adds this prefix and
-            ' the footer a second time.
-            emailBody = StringTable.StringTable.GetMessageText(638534) & toEmail & StringTable.StringTable.GetMessageText(70422) & emailBody
+            ' The prefix and footer go on a local copy, so emailBody itself is left as set.
+            body = StringTable.StringTable.GetMessageText(638534) & toEmail & StringTable.StringTable.GetMessageText(70422) & body
         Else
             'SET TO ADDRESS
             Dim toStr As String = toEmail.Replace(StringTable.StringTable.GetMessageText(21468), StringTable.StringTable.GetMessageText(33868))
@@ -224,7 +224,7 @@ Partial Public Class clsEmailSend
             Call ReadInAddress(mailMsg, bccStr, RecipientKind.BBCAddress)
         End If
 
-        emailBody &= GetNoReplyFooter()
+        body &= GetNoReplyFooter()
 
         'SET THE HEADERS
         If Not fromEmail = "" Then
@@ -247,7 +247,7 @@ Partial Public Class clsEmailSend
         mailMsg.From = fromMail
 
         'SET THE MESSAGE BODY
-        mailMsg.Body = emailBody
+        mailMsg.Body = body
 
         'SET THE IS HTML FORMAT TRUE
         mailMsg.IsBodyHtml = True
@@ -272,7 +272,7 @@ Partial Public Class clsEmailSend
         Dim RetVal As Boolean = False
 
         Dim mail As MailMessage = BuildEmailMessage()
-        Dim smtpMail As New SmtpClient
+        Dim smtpMail As SmtpClient
         ' The server choice is made again on every send.
         If UsingTestingServer() Then
             smtpMail = GetTestingSmtpClient()
@@ -289,6 +289,9 @@ Partial Public Class clsEmailSend
             RetVal = True
         Catch ex As Exception
             RetVal = False
+        Finally
+            mail.Dispose()
+            smtpMail.Dispose()
         End Try
 
         Return RetVal
