@@ -265,7 +265,10 @@ Partial Public Class clsFormWrappers
                 _comodLockForm.ForceReEnableControls(Nothing)
 
             Catch ex As Exception
-                Throw ex
+                CompilerShims.RosterHelpers.UnlockForm(Nothing, UserName, True, False)
+                _comodFiles.GarviDex = ls
+                _comodFiles.Access = AccessCopy
+                Throw
             End Try
 
             Criteria = CStr(LookupText(1037816))
@@ -363,9 +366,9 @@ Partial Public Class clsFormWrappers
 
                 c1 = Nothing
 
-                ' A week total follows every day index that is a positive multiple of 6. For a
-                ' 14-day period that is after indices 6 and 12.
-                If WeekCount > 0 And WeekCount Mod 6 = 0 Then
+                ' A week total follows every seventh day column. For a
+                ' 14-day period that is after indices 6 and 13.
+                If (WeekCount + 1) Mod 7 = 0 Then
                     WeekTotalHeading = CStr(LookupText(246926) & WeekTotalNumber.ToString() & StringTable.StringTable.GetMessageText(257816))
                     WeekTotalNumber += 1
                     WeekTotalAdded = True
@@ -381,7 +384,7 @@ Partial Public Class clsFormWrappers
             Next
 
             ' A closing week total is added when the last day column was not followed by one. In
-            ' the 14-day case that happens after index 13.
+            ' the 10-day case that happens after index 9.
             If Not WeekTotalAdded Then
                 WeekTotalHeading = CStr(LookupText(246926) & WeekTotalNumber.ToString() & StringTable.StringTable.GetMessageText(257816))
                 With GridActions.addColumn(WeekTotalHeading, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
@@ -404,7 +407,7 @@ Partial Public Class clsFormWrappers
                 LastBlankColumn = HoursDataTable.Columns.IndexOf(CStr(LookupText(528106))) - 1
 
                 For ColumnIndex As Integer = FirstBlankColumn To LastBlankColumn
-                    If r(ColumnIndex) = 0 Then
+                    If Not IsDBNull(r(ColumnIndex)) AndAlso r(ColumnIndex) = 0 Then
                         r(ColumnIndex) = DBNull.Value
                     End If
                 Next
