@@ -39,6 +39,7 @@ Partial Public Class clsFormWrappers
                 dr(ts) = 0
             Else
                 dr = Ds(0)
+                If dr.IsNull(ts) Then dr(ts) = 0
             End If
             dr("SourceGroupName") = SiteCode
             dr("SourceGroupName") = SiteCode
