@@ -174,6 +174,7 @@ Partial Public Class clsFormWrappers
 
                         For Each Sheet In Timesheets
                             SheetStart = GetTimesheetStartDate(Sheet)
+                            TsIndex += 1
                             ShowProgress(TsIndex, TsCount, CStr(LookupString(1038306)))
 
                             For DayIdx = 0 To Sheet.Days.Count - 1
@@ -364,7 +365,10 @@ Partial Public Class clsFormWrappers
                 _comodLockForm.ForceReEnableControls(Nothing)
 
             Catch ex As Exception
-                Throw ex
+                CompilerShims.RosterHelpers.UnlockForm(Nothing, UserName, True, False)
+                _comodFiles.GarviDex = lSet
+                _comodFiles.Access = lAcc
+                Throw
             End Try
 
             ' Every row's site code must be a key in SiteNames. Those keys are collected from all
