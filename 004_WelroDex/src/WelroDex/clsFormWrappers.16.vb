@@ -64,6 +64,10 @@ Partial Public Class clsFormWrappers
 
             Else
                 dr = rws(0)
+                If IsDBNull(dr(DayAbbr & "-De")) Then
+                    dr(DayAbbr & "-De") = 0
+                    dr(DayAbbr & "-Co") = 0
+                End If
             End If
 
             dr("PayGroup") = PayGroup
@@ -92,6 +96,10 @@ Partial Public Class clsFormWrappers
 
             ' Public holidays also feed separate totals, on top of the weekday and overall ones.
             If IsPubHol Then
+                If IsDBNull(dr("Total-dohDe")) Then
+                    dr("Total-dohDe") = 0
+                    dr("Total-dohCo") = 0
+                End If
                 dr("Total-dohDe") += HourAmt
                 dr("Total-dohCo") += DayCount
                 dr("Total-doh") = dr("Total-dohDe") / dr("Total-dohCo")
