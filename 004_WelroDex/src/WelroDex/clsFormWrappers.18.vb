@@ -58,6 +58,9 @@ Partial Public Class clsFormWrappers
             Else
                 ' Only the first matching row is used; further matches are left unchanged.
                 newrow = todayrows(0)
+                If IsDBNull(newrow(DateColumn)) Then
+                    newrow(DateColumn) = 0
+                End If
             End If
 
             newrow("SiteCode") = SiteCode
