@@ -208,6 +208,8 @@ Namespace WelroDex
                                                     ThisSplit.Role = LastMobileClockTime.ClockedIntoRole
                                                     ThisSplit.EndTime = LastMobileClockTime.Time
                                                 Else
+                                                    Department = FirstMobileClockTime.Department
+                                                    ClockedIntoRole = FirstMobileClockTime.ClockedIntoRole
                                                     ThisSplit.Department = Department
                                                     ThisSplit.Role = ClockedIntoRole
                                                     ThisSplit.StartTime = FirstMobileClockTime.Time
