@@ -244,7 +244,7 @@ Partial Public Class clsFormWrappers
         ''' Uses VB late-bound equality on the runtime types of a and b.
         ''' </summary>
         Friend Shared Function IsObjectEqual(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean) As Boolean
-            Return a = b
+            Return Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(a, b, textCompare)
         End Function
 
         Friend Shared Function GetGridCell(ByVal grid As Object, ByVal row As Integer, ByVal col As Object) As Object
