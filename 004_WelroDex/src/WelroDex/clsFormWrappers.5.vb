@@ -335,7 +335,10 @@ Partial Public Class clsFormWrappers
                 _comodLockForm.ForceReEnableControls(Nothing)
 
             Catch ex As Exception
-                Throw ex
+                CompilerShims.RosterHelpers.UnlockForm(Nothing, strOrg, True, False)
+                _comodFiles.GarviDex = savedSettings
+                _comodFiles.Access = savedAccess
+                Throw
 
             End Try
 
@@ -398,7 +401,7 @@ Partial Public Class clsFormWrappers
                     timesCol.AllowDraggingForColumn = False
                 End If
                 dayCol = Nothing
-                If dayNo > 0 And dayNo Mod 6 = 0 Then
+                If dayNo Mod 7 = 6 Then
                     weekCaption = StringTable.StringTable.GetMessageText(246926) & s.ToString() & StringTable.StringTable.GetMessageText(257816)
                     s += 1
                     weekTotalAdded = True
