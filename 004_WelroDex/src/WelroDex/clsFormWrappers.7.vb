@@ -25,7 +25,7 @@ Partial Public Class clsFormWrappers
     Public Class frmRGRosterBudgetByPayCategory
         Inherits frmRGMultiSiteTimeSheet
 
-        Public Sub FormLoad(sender As Object, e As System.EventArgs)
+        Public Sub FormLoad(sender As Object, e As System.EventArgs) Handles Me.Load
             ReportID = StringTable.StringTable.GetMessageText(598232)
             BaseReportId = ReportID
             Me.chkPrintShifts.Visible = False
@@ -67,7 +67,7 @@ Partial Public Class clsFormWrappers
         Inherits frmRGStaffList
 
 
-        Public Sub FormLoad(sender As Object, e As System.EventArgs)
+        Public Sub FormLoad(sender As Object, e As System.EventArgs) Handles Me.Load
             Me.ReportID = Me.ReportID & StringTable.StringTable.GetMessageText(210454)
             BaseReportId = ReportID
             chkPWDOnly.Visible = False
