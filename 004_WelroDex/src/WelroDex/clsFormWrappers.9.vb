@@ -45,7 +45,9 @@ Partial Public Class clsFormWrappers
                             If Me.chkShowPaidValues.Checked Then
                                 If CompilerShims.RosterHelpers.CanSeeFinancials() Then
                                     sPaidColumn = alloc & My.Resources.PAP_report_lookup_tables.entitlementFlag
-                                    oRow(_columnPrefix & My.Resources.PAP_report_lookup_tables.entitlementFlag) = oRow(_columnPrefix & My.Resources.PAP_report_lookup_tables.entitlementFlag) + oRow(sPaidColumn)
+                                    If oRetVal.Columns.Contains(sPaidColumn) AndAlso Not IsDBNull(oRow(sPaidColumn)) Then
+                                        oRow(_columnPrefix & My.Resources.PAP_report_lookup_tables.entitlementFlag) = oRow(_columnPrefix & My.Resources.PAP_report_lookup_tables.entitlementFlag) + oRow(sPaidColumn)
+                                    End If
                                 End If
                             End If
                         End If
