@@ -190,7 +190,10 @@ Partial Public Class clsFormWrappers
                 _comodLockForm.ForceReEnableControls(Nothing)
 
             Catch ex As Exception
-                Throw ex
+                Global.CompilerShims.RosterHelpers.UnlockForm(Nothing, userNme, True, False)
+                _comodFiles.GarviDex = CloneGarviDex
+                _comodFiles.Access = CloneAccess
+                Throw
             End Try
 
             Dim tSortOrder As String = Global.StringTable.StringTable.GetMessageText(1037816)
@@ -282,10 +285,9 @@ Partial Public Class clsFormWrappers
 
                 tJobReq = Nothing
 
-                ' The first subtotal follows the seventh day (iCol 0 to 6), and later ones follow
-                ' every further six days. For 14 days, subtotals come after iCol 6 and 12, and the
-                ' closing one below comes after iCol 13.
-                If iCol > 0 And iCol Mod 6 = 0 Then
+                ' A subtotal follows every seventh day (iCol 0 to 6, 7 to 13, and so on). For 14
+                ' days, subtotals come after iCol 6 and 13, so no closing one is added below.
+                If (iCol + 1) Mod 7 = 0 Then
                     SubTotalName = CStr(LoadResourceString(246926) & SubTotalNo.ToString() & Global.StringTable.StringTable.GetMessageText(257816))
                     SubTotalNo += 1
                     SubTotalAdded = True
@@ -323,7 +325,7 @@ Partial Public Class clsFormWrappers
                 ' before the column named by resource 528106. Zeros there are shown blank.
                 LastHourCol = HoursDataTable.Columns.IndexOf(CStr(LoadResourceString(528106))) - 1
                 For iCol As Integer = FirstHourCol To LastHourCol
-                    If drNurse(iCol) = 0 Then
+                    If Not IsDBNull(drNurse(iCol)) AndAlso drNurse(iCol) = 0 Then
                         drNurse(iCol) = DBNull.Value
                     End If
                 Next
