@@ -54,7 +54,7 @@ Partial Public Class clsGenericAccrImport
                     ' start + 1.
                     blockEndRow = blockStartRow + (lastHeadingRow - firstHeadingRow)
                 End If
-                If blockStartRow > 0 And blockStartRow > searchFromRow And blockEndRow > searchFromRow Then
+                If blockStartRow >= 0 And blockStartRow >= searchFromRow And blockEndRow >= searchFromRow Then
                     ' The same number of rows as sit above the first headings are hidden above
                     ' each block. For example, with headings starting at row 2, the two rows above
                     ' every repeat are hidden.
