@@ -86,6 +86,7 @@ Partial Public Class clsGenericAccrImport
     Dim RowAccrual As clsGenericAccrualInfo
     Dim RowValue As Double
     Dim ErrorText As String
+    Dim StaffRow As Integer
 
     'find the columns of the identifying fields
     If True Or fileMapping.FindstaffUsing = clsFileMapping.eHowToFindStaff.By_ExternalPayrollCode Then
@@ -163,7 +164,7 @@ Partial Public Class clsGenericAccrImport
             End If
           End If
 
-          If xDatesCol > 0 Then
+          If xDatesCol >= 0 Then
             EditDate = CDate(Finalgrid(xRow, xDatesCol))
           End If
 
@@ -495,6 +496,7 @@ Partial Public Class clsGenericAccrImport
           End Select
 
           ' Any exception abandons this staff block. CurrentRow then moves on by only one row.
+          StaffRow = CurrentRow
           Try
             If StaffCode <> "" Then
               If Not AccrualInfo.ContainsKey(StaffCode) Then
@@ -652,6 +654,10 @@ Partial Public Class clsGenericAccrImport
               End If
             End If
           Catch ex As Exception
+            CurrentRow = StaffRow
+            ErrorText = LookupString(25746) & StaffRow.ToString() & LookupString(25764)
+            ErrorText = ErrorText & LookupString(25774) & StaffDesc & LookupString(4824) & ex.Message
+            ErrorList.Add(ErrorText)
           End Try
 
         End If
