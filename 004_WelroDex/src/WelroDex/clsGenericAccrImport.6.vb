@@ -68,7 +68,7 @@ Partial Public Class clsGenericAccrImport
                             If child.Attributes.Count > 0 Then
                                 If child.Attributes(0).Name = "FieldNo" Then
                                     ' A non-numeric FieldNo throws here, and the outer handler
-                                    ' swallows it, leaving the new row partly filled.
+                                    ' passes it on to the caller.
                                     intFieldNo = CInt(child.Attributes(0).Value)
                                     If intFieldNo > _flexGrid.Cols.Count - 1 Then
                                         _flexGrid.Cols.Count = intFieldNo + 1
@@ -103,6 +103,7 @@ Partial Public Class clsGenericAccrImport
                 End If
             End If
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -118,10 +119,10 @@ Partial Public Class clsGenericAccrImport
             objExcelApp.Visible = False
 
             objExcelApp.Workbooks.Open(FromFilename)
-            ' The search is case-sensitive, so "book.xlsb" becomes "book.xlsx". If ".xlsb" is
+            ' The search ignores case, so "book.xlsb" or "book.XLSB" becomes "book.xlsx". If ".xlsb" is
             ' absent, the length becomes -1, Mid throws, and the function returns False with that
             ' message.
-            ToFileName = Mid(ToFileName, 1, InStrRev(ToFileName, ".xlsb", -1, CompareMethod.Binary) - 1) & ".xlsx"
+            ToFileName = Mid(ToFileName, 1, InStrRev(ToFileName, ".xlsb", -1, CompareMethod.Text) - 1) & ".xlsx"
 
             Try
                 ' Any failure to delete the old output is ignored and left for SaveAs to raise.
