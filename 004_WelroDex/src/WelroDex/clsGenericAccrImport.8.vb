@@ -165,7 +165,7 @@ Partial Public Class clsGenericAccrImport
         ' Adds blank rows so that row_no is a valid index before it is written.
         If row_no > rows.Count - 1 Then
 
-            For n = rows.Count - 1 To row_no
+            For n = rows.Count To row_no
 
                 new_row = New List(Of String)
 
