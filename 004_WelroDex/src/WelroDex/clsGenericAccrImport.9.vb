@@ -125,7 +125,7 @@ Partial Public Class clsGenericAccrImport
           End If
         End If
       End If
-      CollectXmlRows(xmlnode, CStr(xmlRowCount + 1), CInt(RowGroup), columnnames, Rows, blnMergerLoaded)
+      CollectXmlRows(xmlnode, RowGroup, xmlRowCount + 1, columnnames, Rows, blnMergerLoaded)
     Next
 
     Return True
