@@ -200,6 +200,9 @@ Public Class clsLeaveHandler
                         shiftConsidered.StaffCode = leaveDate.getStaffCode
                         For Each leaveSplit As clRoster.clSplit In leaveDate.getLeaveShiftStruct.ContainedSplits
                             Dim newSplit As New ObsaTo.Core.Roster.Split
+                            If leaveSplit.Department = "" Then
+                                leaveSplit.Department = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, leaveDate.getStaffCode)
+                            End If
                             newSplit.Department = leaveSplit.Department
                             newSplit.EndShiftType = CType(leaveSplit.EndShiftType, ObsaTo.Core.ShiftEndType)
                             newSplit.EndTime = leaveSplit.Span.EndTime.ToDate(CurrentDate, False)
@@ -309,6 +312,9 @@ Public Class clsLeaveHandler
                         shiftConsidered.EndOfShiftType = SolriNia.Core.ShiftEndType.NORMAL
                         For Each leaveSplit As clRoster.clSplit In leaveDate.getLeaveShiftStruct.ContainedSplits
                             Dim newSplit As New SolriNia.Core.Split
+                            If leaveSplit.Department = "" Then
+                                leaveSplit.Department = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, leaveDate.getStaffCode)
+                            End If
                             newSplit.Department = leaveSplit.Department
                             newSplit.EndShiftType = CType(leaveSplit.EndShiftType, SolriNia.Core.ShiftEndType)
                             newSplit.EndTime = leaveSplit.Span.EndTime.ToDate(CurrentDate, False)
