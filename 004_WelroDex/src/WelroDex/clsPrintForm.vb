@@ -155,6 +155,8 @@ Public Class clsPrintForm
         ' Both handles must be released before either Graphics object is used again.
         myFrmGraphics.ReleaseHdc(dc1)
         mg.ReleaseHdc(dc2)
+        mg.Dispose()
+        myFrmGraphics.Dispose()
     End Sub
 
     'Copy the bits directly with the GDI function
