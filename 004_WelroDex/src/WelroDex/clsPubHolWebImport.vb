@@ -151,6 +151,8 @@ Public Class clsPubHolWebImport
             resp = req.GetResponse
             RespStream = New IO.StreamReader(resp.GetResponseStream)
             buf = RespStream.ReadToEnd
+            RespStream.Close()
+            resp.Close()
 
             'dissect raw calendar to the state key
             DissectICalIntoList(ExcludePartDayHolidays, StateFullName, mHolsByState, buf)
@@ -176,13 +178,13 @@ Public Class clsPubHolWebImport
                 Dim PartDayInfo As String = ""
 
                 If mBl_A(HolNdx).ToString.Contains("DTSTART;VALUE=DATE:") Then
-                    Dim tt As String = mBl_A(HolNdx).ToString
+                    Dim tt As String = EventTextAt(mBl_A, HolNdx)
                     ' Exactly 8 characters are taken after the prefix, which gives the yyyyMMdd
                     ' key.
                     HolDate = Mid(mBl_A(HolNdx), InStr(mBl_A(HolNdx), "DTSTART;VALUE=DATE:") + Len("DTSTART;VALUE=DATE:"), 8)
-                    HolTit = Mid(mBl_A(HolNdx), InStr(mBl_A(HolNdx), "SUMMARY:") + Len("SUMMARY:")).Split(vbLf)(0).Trim
+                    HolTit = Mid(tt, InStr(tt, "SUMMARY:") + Len("SUMMARY:")).Split(vbLf)(0).Trim
                     If tt.Contains("CATEGORIES:") Then
-                        PartDayInfo = Mid(mBl_A(HolNdx), InStr(mBl_A(HolNdx), "CATEGORIES:") + Len("CATEGORIES:")).Split(vbLf)(0).Trim
+                        PartDayInfo = Mid(tt, InStr(tt, "CATEGORIES:") + Len("CATEGORIES:")).Split(vbLf)(0).Trim
                         HolTit &= " - Starts " & PartDayInfo & ", ends24:00 Hrs"
                     Else
                         PartDayInfo = ""
@@ -216,6 +218,18 @@ Public Class clsPubHolWebImport
 
         Return tSuccess
 
+    End Function
+
+    Private Function EventTextAt(Lines As String(), Ndx As Integer) As String
+        Dim First As Integer = Ndx
+        Do While First > 0 AndAlso Not Lines(First).StartsWith("BEGIN:VEVENT")
+            First -= 1
+        Loop
+        Dim Last As Integer = Ndx
+        Do While Last < Lines.Length - 1 AndAlso Not Lines(Last).StartsWith("END:VEVENT")
+            Last += 1
+        Loop
+        Return String.Join(vbLf, Lines, First, Last - First + 1)
     End Function
 
 #End Region
