@@ -36,6 +36,8 @@ Public Class clsScrnPrintRoster
         ' The name is relative, so the file lands in the current directory and each call
         ' overwrites the last one.
         bm.Save(sFile, ImageFormat.Jpeg)
+        bm.Dispose()
+        p.Dispose()
 
         Return
     End Sub
