@@ -18,8 +18,7 @@ Partial Public Class clsSiteFiles
     ''' <summary>
     ''' Returns one clRosterSales per department followed by a totals line, or a single unnamed line
     ''' for the whole site. The GarviDex and Groups globals are switched to this site's values for
-    ''' the duration and put back afterwards. Any exception is swallowed, so the list can come back
-    ''' partial or empty.
+    ''' the duration and put back afterwards. Any exception is passed on to the caller.
     ''' </summary>
     Public Function _GetSalesGridData_ForSite(ByVal Form As Form, ByVal RosterStartDate As Date, ByVal AccessibleDepartments As List(Of String)) As List(Of clRosterSales)
         Dim SalesList As New List(Of clRosterSales)
@@ -211,8 +210,8 @@ Partial Public Class clsSiteFiles
                     For i As Integer = 0 To .ProjectedWages.Count - 1
                         Dim dWages As Single = .ProjectedWages(i)
                         ' This assumes ProjectedSales has at least as many days as ProjectedWages.
-                        ' A shorter list throws, the outer Catch swallows it, and the totals line
-                        ' is never added.
+                        ' A shorter list throws, the exception is passed to the caller, and the
+                        ' totals line is never added.
                         Dim dSales As Single = .ProjectedSales(i)
                         If dSales = 0.0 Then
                             .ProjectedWagePercent.Add(0.0)
@@ -278,13 +277,13 @@ Partial Public Class clsSiteFiles
                 SalesList.Add(New clRosterSales("", RosterStartDate, Roster, OldRoster, APIRoster, NewSubmittedForLunchHistory, Submitted, lstRolesUsed, True))
             End If
         Catch ex As Exception
-
+            Throw
+        Finally
+            CompilerShims.RosterHelpers.UnlockForm(ParentForm, ProgressCaption, True, False)
+            ' The globals are restored here whether or not the build succeeded.
+            SetGlobalsToValue(eGlobalFiles.GarviDex, OldGarviDex)
+            SetGlobalsToValue(eGlobalFiles.Groups, OldGroups)
         End Try
-        CompilerShims.RosterHelpers.UnlockForm(ParentForm, ProgressCaption, True, False)
-        ' The Catch above swallows every exception, so the globals are restored whether or not the
-        ' build succeeded.
-        SetGlobalsToValue(eGlobalFiles.GarviDex, OldGarviDex)
-        SetGlobalsToValue(eGlobalFiles.Groups, OldGroups)
         Return SalesList
     End Function
 
