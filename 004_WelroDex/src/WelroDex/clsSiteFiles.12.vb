@@ -107,6 +107,7 @@ Partial Public Class clsSiteFiles
 
         If Site_GarviDex() Is Nothing Then
             ' Returning here leaves AllStaff and CoreStaffCache as they were.
+            _comodFiles.GarviDex = SiteGarviDexLocal
             Exit Sub
         End If
 
@@ -286,6 +287,7 @@ Partial Public Class clsSiteFiles
                     ' Returns 0 when the role's accrual code is not defined for the pay group.
                     If AccrualIndex >= 0 Then
                         EntryAccrualIndex = TempAccrualEntry.IndexOfAccrual(RoleAccrual)
+                        If EntryAccrualIndex < 0 Then Return 0
                         TempAccrualItem = TempAccrualEntry.Accruals(EntryAccrualIndex)
                         ' The balance is worked out at the end of the AsAt day from the start
                         ' date, the accrual definition and the entry's adjustments.
