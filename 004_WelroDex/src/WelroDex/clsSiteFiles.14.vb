@@ -108,7 +108,7 @@ Partial Public Class clsSiteFiles
                         With calcV2
 
                             .ByDay = calcV1.ByDay
-                            .Col = calcV2.Col
+                            .Col = calcV1.Col
                             .Cols = Clone(calcV1.Cols)
                             .Cols2 = Clone(calcV1.Cols2)
                             .Figure = calcV1.Figure
