@@ -239,6 +239,7 @@ Partial Public Class clsSiteFiles
             For i As Integer = 0 To convStaffList.Items.Count - 1 Step +1
                 newTS.Staff.Add(convStaffList.Items(i))
             Next
+            Exit Function
         End If
 
         ' Only old staff with a non-empty code that matches a converted ID are added. If several
