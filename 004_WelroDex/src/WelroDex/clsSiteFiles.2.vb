@@ -272,7 +272,7 @@ Partial Public Class clsSiteFiles
             FunctionCacheOne.FunctionResult = LeaveCache
             rv = Clone(LeaveCache)
         Else
-            rv = CType(FunctionCacheOne.FunctionResult, clLeave)
+            rv = Clone(CType(FunctionCacheOne.FunctionResult, clLeave))
         End If
 
         Return rv
