@@ -60,8 +60,6 @@ Partial Public Class clsSiteFiles
                 Return CoreGarviDexCache.Sites(0).FullSiteName
             ElseIf GlobalSettings2.Sites.IndexOf(SiteCode) >= 0 Then
                 Return GlobalSettings2.Sites(GlobalSettings2.Sites.IndexOf(SiteCode)).FullSiteName.Trim
-            Else
-                Return Trim(CoreGarviDexCache.Sites(0).FullSiteName)
             End If
         End If
 
@@ -88,9 +86,10 @@ Partial Public Class clsSiteFiles
 
         If GlobalSettings2.Sites.IndexOf(SiteCode) >= 0 Then
             Return GlobalSettings2.Sites(GlobalSettings2.Sites.IndexOf(SiteCode)).FullSiteName
-        Else
+        ElseIf CoreGarviDexCache.Sites.Count > 0 Then
             Return CoreGarviDexCache.Sites(0).FullSiteName
         End If
+        Return ""
     End Function
 
     Public Function Site_ListOfRosters(ByVal Form As Form) As List(Of Roster)
@@ -99,11 +98,11 @@ Partial Public Class clsSiteFiles
 
         ' FromDate and ToDate stay at their default values here. This overload shares
         ' FunctionCacheTwo with the ranged one, so each can replace the other's cached entry.
-        If Not LeaveCache Is Nothing Then If FunctionCacheTwo.CacheDirty(FromDate, ToDate) = False Then Return Clone(FunctionCacheTwo.FunctionResult)
-        LeaveCache = Nothing
+        If Not RosterCache Is Nothing Then If FunctionCacheTwo.CacheDirty(FromDate, ToDate) = False Then Return Clone(FunctionCacheTwo.FunctionResult)
+        RosterCache = Nothing
 
-        ' Rosters load with the 1 Jan 1900 sentinel only when nothing is cached; an existing
-        ' RosterCache from a ranged call is reused as it is.
+        ' Rosters load with the 1 Jan 1900 sentinel only when nothing is cached; the RosterCache
+        ' is cleared above whenever the cached range does not match.
         If RosterCache Is Nothing Then _GetRosters_ForSite(Form, #1/1/1900#, #1/1/1900#)
 
         ' The first and last parameter slots record the range so a later call with the same dates
@@ -131,9 +130,9 @@ Partial Public Class clsSiteFiles
         Dim GroupsTemp As Object = GetCurrentGlobalsValue(eGlobalFiles.Groups)
 
         CompilerShims.RosterHelpers.UnlockForm(ParentForm, ProgressCaption, True, False)
-        ' The default todate becomes 1 Jan 2001 before the range test, and this substituted value
-        ' is what is stored as the cache range below.
-        If Todate = #1/1/1900# Then Todate = "1 Jan 2001"
+        ' The default todate becomes the latest possible date before the range test, and this
+        ' substituted value is what is stored as the cache range below.
+        If Todate = #1/1/1900# Then Todate = Date.MaxValue
 
         Dim dtFromdateTemp As Date = fromdate, dtTodateTemp As Date = todate
 
@@ -164,7 +163,7 @@ Partial Public Class clsSiteFiles
                     End If
                 Next
 
-                DatesList.Sort()
+                DatesList.Sort(Function(x As String, y As String) Date.ParseExact(x, "ddd d MMM yyyy", Nothing).CompareTo(Date.ParseExact(y, "ddd d MMM yyyy", Nothing)))
                 TheseTimeSheetDates = DatesList
             End If
 
@@ -216,16 +215,16 @@ Partial Public Class clsSiteFiles
             If NewDatesList.Count = 0 Then
                 TheseRosterDates = NewDatesList
             Else
-                NewDatesList.Sort(Function(x As String, y As String) y.CompareTo(x))
+                NewDatesList.Sort(Function(x As String, y As String) CDate(y).CompareTo(CDate(x)))
 
                 ' Days in one roster period; a period starting on a listed date covers that day
                 ' plus Fortnightly - 1 more.
                 Dim Fortnightly As Integer = 7
                 If _comodFiles.GarviDex.FortnightlyRoster = True Then Fortnightly = 14
 
-                ' The list is sorted newest first here, so the last entry is the oldest roster
+                ' The list is sorted newest first here, so the first entry is the newest roster
                 ' date.
-                If toDate = #1/1/1900# Then toDate = NewDatesList(NewDatesList.Count - 1)
+                If toDate = #1/1/1900# Then toDate = NewDatesList(0)
                 Dim ListOfDatesFromNewDatesList As List(Of String) = New List(Of String)
 
                 ' Walks every day from FromDate to toDate and maps it to the roster period
@@ -254,7 +253,7 @@ Partial Public Class clsSiteFiles
                 NewDatesList = ListOfDatesFromNewDatesList
 
                 ' put newer folders at the front.
-                NewDatesList.Sort(Function(x As String, y As String) y.CompareTo(x))
+                NewDatesList.Sort(Function(x As String, y As String) CDate(y).CompareTo(CDate(x)))
                 TheseRosterDates = NewDatesList
             End If
         End If
@@ -297,12 +296,12 @@ Partial Public Class clsSiteFiles
     End Function
 
     Public Function Site_ListOfTimeSheets(ByVal Form As Form, ByVal FromDate As Date, ByVal ToDate As Date, Optional ByVal MostRecentOnly As Boolean = False, Optional ByVal DoNotReadCentralPayrollTS As Boolean = False, Optional ByVal bolIncludeSub As Boolean = False) As List(Of Timesheet)
-        ' MostRecentOnly is not part of the cache key; it only picks the last timesheet, so the
-        ' list must hold at least one item.
+        ' MostRecentOnly is not part of the cache key; it only picks the last timesheet, when the
+        ' list holds any.
         If FunctionCacheSix.CacheDirty(FromDate, ToDate, DoNotReadCentralPayrollTS, bolIncludeSub) = False Then
             If MostRecentOnly = True Then
                 Dim TheseTimesheets As New List(Of Timesheet)
-                TheseTimesheets.Add(CType(FunctionCacheSix.FunctionResult(FunctionCacheSix.FunctionResult.Count - 1), Timesheet))
+                If FunctionCacheSix.FunctionResult.Count > 0 Then TheseTimesheets.Add(Clone(CType(FunctionCacheSix.FunctionResult(FunctionCacheSix.FunctionResult.Count - 1), Timesheet)))
                 Return TheseTimesheets
             Else
                 Return Clone(FunctionCacheSix.FunctionResult)
@@ -322,7 +321,7 @@ Partial Public Class clsSiteFiles
 
         If MostRecentOnly = True Then
             Dim TheseTimesheets As New List(Of Timesheet)
-            TheseTimesheets.Add(Clone(TimesheetCache(TimesheetCache.Count - 1)))
+            If TimesheetCache.Count > 0 Then TheseTimesheets.Add(Clone(TimesheetCache(TimesheetCache.Count - 1)))
             Return TheseTimesheets
         Else
             Return Clone(TimesheetCache)
