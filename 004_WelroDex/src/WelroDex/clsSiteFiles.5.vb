@@ -261,8 +261,9 @@ Partial Public Class clsSiteFiles
             If table IsNot Nothing Then
                 If table.Rows.Count > 0 Then
                     For index As Integer = 0 To table.Rows.Count - 1
-                        ' A DBNull in this column makes CStr throw, and the catch below then skips
-                        ' every remaining row without reporting it.
+                        ' A row with a DBNull in this column is skipped, and the remaining rows
+                        ' are still read.
+                        If table.Rows(index).IsNull(StringResources2.StringTable.GetMessageText(87932)) Then Continue For
                         Dim pgName As String = CStr(table.Rows(index)(StringResources2.StringTable.GetMessageText(87932)))
                         ' Only names from the table are checked for duplicates, and the check is
                         ' case-sensitive. Repeated names within the pay group are all kept.
