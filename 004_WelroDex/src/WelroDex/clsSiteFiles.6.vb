@@ -46,8 +46,11 @@ Partial Public Class clsSiteFiles
             ' and the previous one is put back afterwards.
             Dim PreviousAPI As ObsaTo.Core = _comodMain.BridaToAPIv2_0
             _comodMain.BridaToAPIv2_0 = BridaToAPIObj
-            _comodSerialise.ReadLeave(ParentForm, LeaveEvents0, LeaveEvents1, False, "", True, True)
-            _comodMain.BridaToAPIv2_0 = PreviousAPI
+            Try
+                _comodSerialise.ReadLeave(ParentForm, LeaveEvents0, LeaveEvents1, False, "", True, True)
+            Finally
+                _comodMain.BridaToAPIv2_0 = PreviousAPI
+            End Try
 
             LeaveCache = LeaveEvents1
 
