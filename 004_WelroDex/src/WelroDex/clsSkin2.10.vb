@@ -43,7 +43,7 @@ Partial Public Class clsSkin2
                 ' property.
                 For Each mItem As Object In CType(CallByName(ctl, GetResourceString(27356), CallType.Get), IEnumerable)
                     Dim pnl As ImageCardControl = MakeMenuPanel(mItem, activeColors, 0, Nothing)
-                    gbx.Add(pnl)
+                    If pnl IsNot Nothing Then gbx.Add(pnl)
                 Next
                 CallByName(ctl, StringResources2.StringTable.GetMessageText(27324), CallType.Let, False)
             End If
