@@ -109,6 +109,8 @@ Partial Public Class clsSkin2
                 ' Only labels for items with sub-items open a drop-down when clicked.
                 If TopMenu.DropDownItems.Count > 0 Then
                     AddHandler SubM.Click, AddressOf TopMenu.ShowDropDown
+                Else
+                    AddHandler SubM.Click, AddressOf TopMenu.PerformClick
                 End If
             End If
         End With
