@@ -250,6 +250,7 @@ Partial Public Class clsSkin2
             Dim rect = New Rectangle(Point.Empty, e.ToolStrip.Size)
             br = New SolidBrush(_ownerTheme.FormTitle.BackColor.Value)
             e.Graphics.FillRectangle(br, rect)
+            br.Dispose()
 
         End Sub
         Protected Overrides Sub OnRenderButtonBackground(ByVal e As ToolStripItemRenderEventArgs)
@@ -262,8 +263,8 @@ Partial Public Class clsSkin2
             Else
                 b = New SolidBrush(_ownerTheme.FormTitle.BackColor.Value)
             End If
-            Dim c As New SolidBrush(e.Item.BackColor)
             e.Graphics.FillRectangle(b, rect)
+            b.Dispose()
         End Sub
 
     End Class
