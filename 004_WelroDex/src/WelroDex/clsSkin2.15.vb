@@ -10,6 +10,7 @@ Partial Public Class clsSkin2
             Dim MyControlRectangle As New Rectangle(Point.Empty, e.ToolStripPanel.Size)
             Dim MyBrush As New SolidBrush(Color.Red)
             e.Graphics.FillRectangle(MyBrush, MyControlRectangle)
+            MyBrush.Dispose()
         End Sub
 
         ''' <summary>
