@@ -35,8 +35,8 @@ Partial Public Class clsSkin2
                             CType(Item, RadioButton).FlatAppearance.BorderSize = 1
                         End If
 
-                        Dim tmpFont As System.Drawing.Font = CType(Item, RadioButton).Font
-                        CType(Item, RadioButton).Font = New System.Drawing.Font(tmpFont.FontFamily, 9.0F, System.Drawing.FontStyle.Underline)
+                        Dim tmpFont As System.Drawing.Font = Item.Font
+                        Item.Font = New System.Drawing.Font(tmpFont.FontFamily, 9.0F, System.Drawing.FontStyle.Underline)
                     End If
                 End If
             End If
@@ -110,7 +110,10 @@ Partial Public Class clsSkin2
             CType(Sender, Button).FlatAppearance.BorderSize = 1
             tmpButton = CType(Sender, Button)
 
-            Dim size As SizeF = tmpButton.CreateGraphics.MeasureString(tmpButton.Text, tmpButton.Font)
+            Dim size As SizeF
+            Using tmpGraphics As System.Drawing.Graphics = tmpButton.CreateGraphics()
+                size = tmpGraphics.MeasureString(tmpButton.Text, tmpButton.Font)
+            End Using
 
             If CInt(size.Width) > Sender.Width Then
             End If
