@@ -118,6 +118,7 @@ Partial Public Class clsSkin2
         ' Painting of ThisForm stays frozen until the LockWindowUpdate(0) call below, so every
         ' step in between must leave that call reachable.
         Helpers2.SkinModule.LockWindowUpdate(CInt(ThisForm.Handle))
+        Try
 
         Dim pnlMain As New Panel
 
@@ -147,7 +148,9 @@ Partial Public Class clsSkin2
 
         ' Example: a 1080-pixel-high primary screen gives a 1000-pixel form.
         Item.Height = Screen.PrimaryScreen.Bounds.Height - 80
-        Helpers2.SkinModule.LockWindowUpdate(0)
+        Finally
+            Helpers2.SkinModule.LockWindowUpdate(0)
+        End Try
 
     End Sub
 
