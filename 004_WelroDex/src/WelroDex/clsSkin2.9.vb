@@ -63,7 +63,7 @@ Namespace WelroDex
                         ' Panels are made and listed for hidden entries too, so SetPanelColors
                         ' receives them, but only visible entries are added to the flow panel.
                         bgPanelList.Add(BGPanel)
-                        If CBool(menuItem.Visible) Then
+                        If CBool(menuItem.Available) Then
                             panelCount = panelCount + 1
                             If TypeOf menuItem Is ToolStripMenuItem Then
                                 BGPanel.lblHeader.Text = CType(menuItem, ToolStripMenuItem).Text
@@ -83,9 +83,10 @@ Namespace WelroDex
                             newPanel.AutoScroll = True
                             newPanel = Nothing
 
-                            ' Each visible entry is cast to ToolStripMenuItem here, so a visible
-                            ' entry of any other type throws.
-                            SkinReportsAddOption(BGPanel, foreColor.Value, optionFontSize, CType(menuItem, ToolStripMenuItem).DropDownItems, 0)
+                            ' Only ToolStripMenuItem entries have drop-down options to add.
+                            If TypeOf menuItem Is ToolStripMenuItem Then
+                                SkinReportsAddOption(BGPanel, foreColor.Value, optionFontSize, CType(menuItem, ToolStripMenuItem).DropDownItems, 0)
+                            End If
 
                             'Size the panel to the options it holds
                             Dim lastPanel As ImageCardControl = BGPanel
@@ -93,7 +94,7 @@ Namespace WelroDex
                             ' Starting at 10 gives a card with no options a small minimum height.
                             Dim maxBottom As Integer = 10
                             For Each opt As Object In lastPanel.rhsPanel.Controls
-                                If maxRight < opt.Width Then
+                                If maxRight < opt.Width + opt.Left Then
                                     maxRight = CInt(opt.Width + opt.Left)
                                 End If
                                 If opt.Top + opt.Height > maxBottom Then
@@ -168,6 +169,7 @@ Namespace WelroDex
                     .Controls.Add(flp)
                 End With
             Else
+                If ThisForm.Controls.ContainsKey(flp.Name) Then ThisForm.Controls(flp.Name).Dispose()
                 ThisForm.Controls.Add(flp)
             End If
 
