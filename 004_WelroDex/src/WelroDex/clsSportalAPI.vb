@@ -36,10 +36,10 @@ Public Class clsSportalAPI
         End If
 
         ApiUrl &= "&LeaveCodeID=" & LeaveCodeRec.LeaveCodesID
-        ApiUrl &= "&SiteCode=" & LeaveCodeRec.SiteCode
-        ApiUrl &= "&PayGroup=" & LeaveCodeRec.PayGroup
-        ApiUrl &= "&CodeType=" & LeaveCodeRec.CodeType
-        ApiUrl &= "&LeaveCode=" & LeaveCodeRec.LeaveCode
+        ApiUrl &= "&SiteCode=" & Uri.EscapeDataString(LeaveCodeRec.SiteCode & "")
+        ApiUrl &= "&PayGroup=" & Uri.EscapeDataString(LeaveCodeRec.PayGroup & "")
+        ApiUrl &= "&CodeType=" & Uri.EscapeDataString(LeaveCodeRec.CodeType & "")
+        ApiUrl &= "&LeaveCode=" & Uri.EscapeDataString(LeaveCodeRec.LeaveCode & "")
         ApiUrl &= "&LeaveCodeActive=" & LeaveCodeRec.LeaveCodeActive
         ApiUrl &= "&IsBookable=" & LeaveCodeRec.IsBookable
         ApiUrl &= "&isViewable=" & LeaveCodeRec.isViewable
@@ -104,8 +104,8 @@ Public Class clsSportalAPI
         ApiUrl &= "<audit info parameter>" & AuditInfo.ToString
 
         ' Blank or whitespace-only comments are left out, while others are appended untrimmed.
-        If Trim(Comments) <> "" Then ApiUrl &= "&leave_approval_reason=" & Comments
-        If Trim(ApprovalComments) <> "" Then ApiUrl &= "&ApprovalComments=" & ApprovalComments
+        If Trim(Comments) <> "" Then ApiUrl &= "&leave_approval_reason=" & Uri.EscapeDataString(Comments)
+        If Trim(ApprovalComments) <> "" Then ApiUrl &= "&ApprovalComments=" & Uri.EscapeDataString(ApprovalComments)
 
         If BatchThis Then
             Return ApiUrl
