@@ -33,8 +33,7 @@ Public Class clsSqlConnection : Implements IDisposable
     End Sub
 
     Public Sub New(ByVal Svrname As String, ByVal uid As String, ByVal pwd As String, ByVal db As String, Optional ByVal TimeOut As String = "60", Optional ByVal Mars As String = "")
-        ' When both open attempts fail, mycon becomes Nothing, and the Connection getter later
-        ' rebuilds it from config.
+        ' When both open attempts fail, the open exception reaches the caller.
         mycon = MakeSqlClientCon(Svrname, uid, pwd, db, TimeOut, Mars)
     End Sub
 
@@ -68,14 +67,14 @@ Public Class clsSqlConnection : Implements IDisposable
         End Try
         con.ConnectionString = constr
 ' The open is tried exactly twice. The first failure sets tries to 1 and jumps back; the second
-' failure returns Nothing, and the exception is discarded.
+' failure rethrows the exception.
 TryOpen:
         Try
             tries += 1
             con.Open()
         Catch ex As Exception
             If tries <= 1 Then GoTo TryOpen
-            Return Nothing
+            Throw
         End Try
         Return con
     End Function
@@ -196,7 +195,7 @@ TryOpen:
 				End If
 			End If
 		Catch ex As Exception
-			' Open failures reach the caller here, unlike MakeSqlClientCon, which returns Nothing.
+			' Open failures reach the caller here, as in MakeSqlClientCon.
 			Throw
 		End Try
 
