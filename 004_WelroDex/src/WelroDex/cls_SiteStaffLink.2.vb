@@ -223,6 +223,7 @@ Partial Public Class cls_SiteStaffLink
         Try
             Run_SportalSqlCmd(SqlStmt)
         Catch ex As Exception
+            Throw
 
         End Try
 
