@@ -42,7 +42,7 @@ Public Class cls_WlCustomerSitesList : Inherits cls_v2_WlCustomerSitesList
             End Try
         Else
             Dim parsed As Object = JSON.DeserializeObject(settings)
-            StartDateOfFirstTimeSheet = CDate(Format(CDate(parsed("TimeSheetStartDate")), DefaultFormatDate))
+            Return Date.MinValue
         End If
 
         ' An empty result falls back to MinValue, the same as empty settings.
