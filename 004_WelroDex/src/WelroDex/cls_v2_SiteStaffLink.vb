@@ -410,18 +410,18 @@ Namespace WelroDex
         mFields.Add(New clsFieldInfo("MainSiteCode", "MainSiteCode", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         ' LinkedSiteCode and StaffCodeForSite are the two fields DoRead takes, in this order.
         mFields.Add(New clsFieldInfo("LinkedSiteCode", "LinkedSiteCode", "", myFieldTypes.StringField, False, True, False, False, DbType.AnsiStringFixedLength))
-        mFields.Add(New clsFieldInfo("StaffCodeForSite", "StaffCodeForSite", "", myFieldTypes.StringField, False, True, False, False, DbType.Int64))
+        mFields.Add(New clsFieldInfo("StaffCodeForSite", "StaffCodeForSite", "", myFieldTypes.StringField, False, True, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("IsStaff", "IsStaff", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("NonPayRollStaff", "NonPayRollStaff", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("IsAdmin", "IsAdmin", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("IsEnabled", "IsEnabled", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("ExternalPayrollCode", "ExternalPayrollCode", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
-        mFields.Add(New clsFieldInfo("Startdate", "Startdate", "", myFieldTypes.DateField, False, False, False, False, DbType.Currency))
+        mFields.Add(New clsFieldInfo("Startdate", "Startdate", "", myFieldTypes.DateField, False, False, False, False, DbType.DateTime2))
         mFields.Add(New clsFieldInfo("StaffEmailForSite", "StaffEmailForSite", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("StaffFirstNameForSite", "StaffFirstNameForSite", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("StaffSurnameForSite", "StaffSurnameForSite", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("DisplayName", "DisplayName", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
-        mFields.Add(New clsFieldInfo("StaffDOBforSite", "StaffDOBforSite", "", myFieldTypes.DateField, False, False, False, False, DbType.Currency))
+        mFields.Add(New clsFieldInfo("StaffDOBforSite", "StaffDOBforSite", "", myFieldTypes.DateField, False, False, False, False, DbType.DateTime2))
         mFields.Add(New clsFieldInfo("EmployeePhNumber", "EmployeePhNumber", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("EmployeeMobileNumber", "EmployeeMobileNumber", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("PayGroup", "PayGroup", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
@@ -439,17 +439,17 @@ Namespace WelroDex
         mFields.Add(New clsFieldInfo("StaffTerminated", "StaffTerminated", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         ' Nothing in this class ties TerminationDate to StaffTerminated. Setting one leaves the
         ' other unchanged.
-        mFields.Add(New clsFieldInfo("TerminationDate", "TerminationDate", "", myFieldTypes.DateField, False, False, False, False, DbType.Currency))
+        mFields.Add(New clsFieldInfo("TerminationDate", "TerminationDate", "", myFieldTypes.DateField, False, False, False, False, DbType.DateTime2))
         mFields.Add(New clsFieldInfo("InvalidEmail", "InvalidEmail", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         mFields.Add(New clsFieldInfo("DoNotShowOnPrintedRoster", "DoNotShowOnPrintedRoster", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         ' The four audit fields are filled only by whoever sets the properties. No code here
         ' stamps them on save.
         mFields.Add(New clsFieldInfo("WhoCreated", "WhoCreated", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
-        mFields.Add(New clsFieldInfo("WhenCreated", "WhenCreated", "", myFieldTypes.DateField, False, False, False, False, DbType.Currency))
+        mFields.Add(New clsFieldInfo("WhenCreated", "WhenCreated", "", myFieldTypes.DateField, False, False, False, False, DbType.DateTime2))
         mFields.Add(New clsFieldInfo("WhoChanged", "WhoChanged", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
-        mFields.Add(New clsFieldInfo("WhenChanged", "WhenChanged", "", myFieldTypes.DateField, False, False, False, False, DbType.Currency))
+        mFields.Add(New clsFieldInfo("WhenChanged", "WhenChanged", "", myFieldTypes.DateField, False, False, False, False, DbType.DateTime2))
         mFields.Add(New clsFieldInfo("RecordStatus", "RecordStatus", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
-        mFields.Add(New clsFieldInfo("LengthofWorkDayForLeave", "LengthofWorkDayForLeave", "", myFieldTypes.NumericField, False, False, False, False, DbType.DateTime))
+        mFields.Add(New clsFieldInfo("LengthofWorkDayForLeave", "LengthofWorkDayForLeave", "", myFieldTypes.NumericField, False, False, False, False, DbType.Double))
         mFields.Add(New clsFieldInfo("SiteContractAdmin", "SiteContractAdmin", "", myFieldTypes.StringField, False, False, False, False, DbType.AnsiStringFixedLength))
         ' RawStaffCodeForSite is stored separately from StaffCodeForSite. Neither property updates
         ' the other.
