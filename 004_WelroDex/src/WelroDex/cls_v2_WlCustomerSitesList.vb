@@ -1117,7 +1117,7 @@ Public Class cls_v2_WlCustomerSitesList
         ' least an hour in advance. The default of 0 requires no advance notice.
         mFields.Add(New clsFieldInfo("SplitBreakDifferentialMins", 0, clsDbUpdate.myFieldTypes.NumericField,, , , , "Required advance notice for split break modifications in minutes",DbType.Double))
         mFields.Add(New clsFieldInfo("SiteTerminated", "0", clsDbUpdate.myFieldTypes.StringField, , , , , , DbType.AnsiString, True))
-        mFields.Add(New clsFieldInfo("WhenTerminated", Nothing, clsDbUpdate.myFieldTypes.DateField, , , , , , DbType.Currency))
+        mFields.Add(New clsFieldInfo("WhenTerminated", Nothing, clsDbUpdate.myFieldTypes.DateField, , , , , , DbType.DateTime2))
         mFields.Add(New clsFieldInfo("DelayLeaveRequestNotifications", 0, clsDbUpdate.myFieldTypes.StringField, , , , , , DbType.AnsiString))
         mFields.Add(New clsFieldInfo("DelayLeaveRequestEmailingUntil", Nothing, clsDbUpdate.myFieldTypes.StringField, , , , , , DbType.AnsiString))
         mFields.Add(New clsFieldInfo("SiteTimeOffsetID", "", clsDbUpdate.myFieldTypes.StringField, , , , , , DbType.AnsiString))
