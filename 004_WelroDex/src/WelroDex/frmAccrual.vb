@@ -36,7 +36,7 @@ Public Class frmAccrual
         Me.StartDate = StartDate
 
         CurrentAccrual = Accrual
-        Text = Me.AccrualName & "Accrue for "
+        Text = "Accrue for " & Me.AccrualName
         stf = stfUse
         Me.PayGroup = payUse
         ' Column 1 offers exactly these three strings. ReadAdjustmentsFromGrid rejects any other
@@ -136,11 +136,13 @@ Public Class frmAccrual
                 ThisAdj.TSEndDate.Set = CBool(_grdMain.usrRows(x).Tag.TSEndDate.Set)
                 ThisAdj.TSEndDate.Value = CDate(_grdMain.usrRows(x).Tag.TSEndDate.Value)
                 SetAdjustmentValue(ThisAdj, CStr(_grdMain(2, x).Value), True)
+                ThisAdj.IsSetTo = (CStr(_grdMain(1, x).Value) = SET_TO_VALUE)
+                If CStr(_grdMain(1, x).Value) = SUBTRACT_HOURS Then ThisAdj.Minutes = Math.Abs(ThisAdj.Minutes) * -1
                 adj_date = CDate(_grdMain(0, x).Value)
 
-                ' A row's tag supplies the effective date and time, overriding the typed date. The
-                ' branches below apply only to rows without such a tag.
-                If Not _grdMain.usrRows(x).Tag Is Nothing AndAlso TypeOf _grdMain.usrRows(x).Tag Is ObsaTo.Core.AccrualAdjustment Then
+                ' A row's tag supplies the effective date and time while its date matches the typed
+                ' date. The branches below apply to all other rows.
+                If Not _grdMain.usrRows(x).Tag Is Nothing AndAlso TypeOf _grdMain.usrRows(x).Tag Is ObsaTo.Core.AccrualAdjustment AndAlso CType(_grdMain.usrRows(x).Tag, ObsaTo.Core.AccrualAdjustment).Effective.Date = adj_date.Date Then
                     Try
                         adj_date = CType(_grdMain.usrRows(x).Tag, ObsaTo.Core.AccrualAdjustment).Effective
                     Catch ex As Exception
