@@ -120,8 +120,12 @@ Namespace WelroDex
                     End If
                 Next
 
-                ' This also holds when only the top marker was found, since HdrEndRow then stays
-                ' -1.
+                If HdrTopRow < 0 Or HdrEndRow < 0 Then
+                    MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(315030), MsgBoxStyle.OkOnly, StringTable.StringTable.GetMessageText(5122))
+                    Return MappedFlexGrid
+                End If
+
+                ' Both markers were found here; this checks their order.
                 If HdrTopRow > HdrEndRow Then
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(315030), MsgBoxStyle.OkOnly, StringTable.StringTable.GetMessageText(5122))
                     ' The highlight style is created once per grid and then reused by name.
@@ -244,11 +248,14 @@ Namespace WelroDex
                     End If
                 Next
 
-                ' The warning does not stop the build; the steps below run with whatever rows were
-                ' found.
+                ' The warning does not stop the build once the top marker was found; the steps
+                ' below run with whatever rows were found.
                 If Not (HdrTopRow > 0 And HdrEndRow > 0) Then
                     MsgText = StringTable.StringTable.GetMessageText(315182)
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, MsgText, MsgBoxStyle.OkOnly, StringTable.StringTable.GetMessageText(5122))
+                    If HdrTopRow < 0 Then
+                        Return MappedFlexGrid
+                    End If
                 End If
 
                 StampList = New System.Collections.Generic.SortedList(Of String, Label)
@@ -279,10 +286,6 @@ Namespace WelroDex
                     For TitleClm2 = 1 To MappedFlexGrid.Cols.Count - 2
                         TitleCell = fGreFileView.GetUserData(TitleRow, TitleClm2)
                         TitleKey = TitleRow.ToString() & StringTable.StringTable.GetMessageText(21468) & TitleClm2.ToString()
-                        ' The key is overwritten here with the cell's own text. SortedList.Add
-                        ' throws on a duplicate or Nothing key, so two title cells with the same
-                        ' text, or an empty title cell, raise an exception.
-                        TitleKey = CStr(fGreFileView(TitleRow, TitleClm2))
                         If TitleCell IsNot Nothing AndAlso TypeOf TitleCell Is Label AndAlso
                             CallByName(TitleCell, StringTable.StringTable.GetMessageText(26222), CallType.Get) IsNot Nothing AndAlso
                             CallByName(TitleCell, StringTable.StringTable.GetMessageText(26222), CallType.Get).ToString().ToUpper().StartsWith(StringTable.StringTable.GetMessageText(313438).ToUpper()) Then
