@@ -13,9 +13,10 @@ Partial Public Class frmAccrualImportLayout
 
     ''' <summary>
     ''' Builds a layout from the labels placed on the grid, then replaces the saved layout for this
-    ''' pay group and payroll format and writes it to the cloud settings.
+    ''' pay group and payroll format and writes it to the cloud settings. Any failure is shown and
+    ''' gives False.
     ''' </summary>
-    Sub SaveLayoutInfo()
+    Function SaveLayoutInfo() As Boolean
         Dim NewMapping As clsGenericAccrImport.clsFileMapping
         Dim HeaderStartRow As Integer
         Dim HeaderEndRow As Integer
@@ -255,8 +256,11 @@ Partial Public Class frmAccrualImportLayout
             StartupHelpers.StartupTasks.RunStartupTask()
 #End Region
         Catch ex As Exception
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
 
 
 End Class

@@ -6,7 +6,7 @@ Partial Class frmAccrualImportLayout
         ' An invalid layout saves nothing and keeps the dialog open.
         If ValidateLayout() Then
             PrepLayoutGrid()
-            SaveLayoutInfo()
+            If Not SaveLayoutInfo() Then Exit Sub
             Global.MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Layout Saved Successfully", MsgBoxStyle.OkOnly, Nothing)
             ' OK tells the caller the layout was saved.
             Me.DialogResult = Windows.Forms.DialogResult.OK
