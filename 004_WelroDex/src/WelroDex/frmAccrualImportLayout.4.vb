@@ -24,11 +24,11 @@ Partial Public Class frmAccrualImportLayout
         c1 = clsGenericAccrImport.GetC1GridFromXmlFile(strfile)
 
         If c1 IsNot Nothing Then
-            fGreFileView.Cols.Count = c1.Cols.Count
-            fGreFileView.Rows.Count = c1.Rows.Count
-            For r = 1 To c1.Rows.Count - 1
+            fGreFileView.Cols.Count = c1.Cols.Count + 1
+            fGreFileView.Rows.Count = c1.Rows.Count + 1
+            For r = 1 To c1.Rows.Count
 
-                For c = 1 To c1.Cols.Count - 1
+                For c = 1 To c1.Cols.Count
                     ' Row 0 and column 0 are headers, so data shifts by one. Header column 1 shows
                     ' 0, and cell (1,1) holds source cell (0,0).
                     fGreFileView.SetData(0, c, c - 1)
