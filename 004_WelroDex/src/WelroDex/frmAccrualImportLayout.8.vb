@@ -216,6 +216,7 @@ Partial Public Class frmAccrualImportLayout
         grd.BringToFront()
         SkinModule.SkinFormAndFitScreen(x, True)
         x.ShowDialog()
+        x.Dispose()
 
     End Sub
 
