@@ -128,15 +128,15 @@ Public Class frmAddrLookup
             wb.Navigate(New Uri(URLstr))
             wb.Visible = True
 
-            ' The implicit String to Single conversion uses the current culture; an empty value
+            ' The String to Single conversion uses the invariant culture; an empty value
             ' stays 0.
             Dim GPSx As Single = 0
             If mGPSx <> "" Then
-                GPSx = mGPSx
+                GPSx = Single.Parse(mGPSx, System.Globalization.CultureInfo.InvariantCulture)
             End If
             Dim GPSy As Single = 0
             If mGPSy <> "" Then
-                GPSy = mGPSy
+                GPSy = Single.Parse(mGPSy, System.Globalization.CultureInfo.InvariantCulture)
             End If
             txtradd.Text = CompilerShims.RosterHelpers.FormatValuePair(GPSx, GPSy)
             mLocationAddress = txtradd.Text
@@ -156,6 +156,10 @@ Public Class frmAddrLookup
         Dim coordsText As String
         Dim coordPart As String
         Dim parts() As String
+        Dim markerPos As Integer
+        Dim sepPos As Integer
+        Dim startPos As Integer
+        Dim endPos As Integer
 
         currentUrl = wb.Url.AbsoluteUri.ToString
         If currentUrl.Contains(StringTable.StringTable.GetMessageText(215244)) Then
@@ -163,18 +167,27 @@ Public Class frmAddrLookup
                 txturl.Text = currentUrl
                 ' Drops the marker and the three characters before it, so only the text ahead of
                 ' them is kept.
-                urlPrefix = currentUrl.Substring(0, currentUrl.IndexOf(StringTable.StringTable.GetMessageText(215316)) - 3)
-                ' Assumes the prefix is longer than 34 characters and has the marker after
-                ' position 35; otherwise Substring throws, and this handler has no Try.
-                addressText = urlPrefix.Substring(34, urlPrefix.IndexOf(StringTable.StringTable.GetMessageText(105506)) - 35)
+                markerPos = currentUrl.IndexOf(StringTable.StringTable.GetMessageText(215316))
+                If markerPos < 3 Then Exit Sub
+                urlPrefix = currentUrl.Substring(0, markerPos - 3)
+                ' Needs the prefix to be longer than 34 characters with the marker at or after
+                ' position 35; otherwise the page is ignored.
+                sepPos = urlPrefix.IndexOf(StringTable.StringTable.GetMessageText(105506))
+                If sepPos < 35 Then Exit Sub
+                addressText = urlPrefix.Substring(34, sepPos - 35)
                 addressText = addressText.Replace(StringTable.StringTable.GetMessageText(89182), StringTable.StringTable.GetMessageText(4832))
                 pageText = wb.Document.Body.InnerText.ToString
                 pageText = pageText.Replace(StringTable.StringTable.GetMessageText(4824), "")
                 pageText = pageText.Replace(StringTable.StringTable.GetMessageText(215334), "")
                 If pageText.Contains(StringTable.StringTable.GetMessageText(188550)) Then
                     If pageText.Contains(StringTable.StringTable.GetMessageText(215380)) Then
-                        coordsText = pageText.Substring(pageText.IndexOf(StringTable.StringTable.GetMessageText(188550)) + 7, pageText.IndexOf(StringTable.StringTable.GetMessageText(215380)) - pageText.IndexOf(StringTable.StringTable.GetMessageText(188550)) - 7)
-                        If addressText <> "" Then
+                        startPos = pageText.IndexOf(StringTable.StringTable.GetMessageText(188550)) + 7
+                        endPos = pageText.IndexOf(StringTable.StringTable.GetMessageText(215380))
+                        If endPos < startPos Then Exit Sub
+                        coordsText = pageText.Substring(startPos, endPos - startPos)
+                        mGPSx = ""
+                        mGPSy = ""
+                        If addressText.Length >= 4 Then
                             ' Uses the last four characters of the address as an anchor in the
                             ' page text; the address must be at least four characters long.
                             If coordsText.Contains(addressText.Substring(addressText.Length - 4, 4)) Then
@@ -189,8 +202,8 @@ Public Class frmAddrLookup
                                 End If
                             End If
                         End If
-                        ' Runs even when no coordinates were parsed, so the labels can show values
-                        ' left over from an earlier search or manual entry.
+                        ' Runs even when no coordinates were parsed, in which case the labels show
+                        ' empty values.
                         lblGPSx.Text = "GPS Coord X: " & mGPSx
                         lblGPSy.Text = "GPS Coord Y: " & mGPSy
                         txtradd.Text = addressText
