@@ -231,6 +231,8 @@ Public Class frmAdjustments_API
                     e.Cancel = True
                 End If
             Catch
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Please enter a number.", MsgBoxStyle.OkOnly, Nothing)
+                e.Cancel = True
             End Try
         End If
     End Sub
