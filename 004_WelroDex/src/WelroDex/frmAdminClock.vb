@@ -440,11 +440,9 @@ Public Class frmAdminClock
         ' missing any of them, this is refused.
         LocalIndex = MergedClockTimes.Days(DayIndex).Entries.IndexOf(StaffCode)
 
-        If LocalIndex <> -1 Then
-            If AllClockTimes.Days(DayIndex).Entries(AllIndex).ClockTimes.Count <> MergedClockTimes.Days(DayIndex).Entries(LocalIndex).ClockTimes.Count Then
-                MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
-                Exit Sub
-            End If
+        If LocalIndex = -1 OrElse AllClockTimes.Days(DayIndex).Entries(AllIndex).ClockTimes.Count <> MergedClockTimes.Days(DayIndex).Entries(LocalIndex).ClockTimes.Count Then
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
+            Exit Sub
         End If
 
         ' DefaultButton2 makes Cancel the default, so pressing Enter does not delete.
@@ -503,6 +501,7 @@ Public Class frmAdminClock
         End If
 
         r.ShowDialog(Me)
+        r.Dispose()
 
         ' The list is rebuilt after the dialog whatever its result, and this clears the selection.
         PopulateData(Me.dtpDate.Value)
@@ -530,6 +529,7 @@ Public Class frmAdminClock
         End If
 
         r.ShowDialog(Me)
+        r.Dispose()
 
         PopulateData(Me.dtpDate.Value)
 
@@ -625,6 +625,10 @@ Public Class frmAdminClock
                 End If
             Loop
         End Using
+
+        If ErrorText <> "" Then
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, ErrorText, MsgBoxStyle.OkOnly, Nothing)
+        End If
 
         If ClockItems IsNot Nothing AndAlso ClockItems.Count > 0 Then
             AddErrorText = ""
