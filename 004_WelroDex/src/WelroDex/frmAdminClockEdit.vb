@@ -161,7 +161,7 @@ Public Class frmAdminClockEdit
                     End If
                     ' GPS is stored as a whole number scaled by 100000. For example, 51.123456
                     ' gives 5112346, because CLng rounds to the nearest whole number.
-                    AddClockTime(clsClock.Time, clsClock.IsAdded, clsClock.IsClockIn, clsClock.LocID, clsClock.MobileManualLocation, clsClock.MobileTimeDiffMins, CLng(clsClock.GPSx * 100000), CLng(clsClock.GPSy * 100000), clsClock.OptAllow)
+                    AddClockTime(clsClock.Time, clsClock.IsAdded, clsClock.IsClockIn, clsClock.LocID, clsClock.MobileManualLocation, clsClock.MobileTimeDiffMins, clsClock.IsMobile, clsClock.IsMobileManual, CLng(clsClock.GPSx * 100000), CLng(clsClock.GPSy * 100000), clsClock.OptAllow)
                     clsClock = Nothing
                 Next
             End If
@@ -276,6 +276,7 @@ Public Class frmAdminClockEdit
         End If
 
         frm.ShowDialog(Me)
+        frm.Dispose()
 
     End Sub
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
@@ -327,7 +328,7 @@ Public Class frmAdminClockEdit
         AddClockTime(ClockTime)
     End Sub
 
-    Private Sub AddClockTime(ByVal ClockTime As clTime, ByVal IsAltered As Boolean, ByVal IsClockIn As Boolean, ByVal LocID As Integer, ByVal MobileLocation As String, ByVal MobileTimeDiffMins As Integer, ByVal GPSxTimes100000 As Long, ByVal GPSyTimes100000 As Long, ByVal OptAllow As List(Of OptAllowance.Input))
+    Private Sub AddClockTime(ByVal ClockTime As clTime, ByVal IsAltered As Boolean, ByVal IsClockIn As Boolean, ByVal LocID As Integer, ByVal MobileLocation As String, ByVal MobileTimeDiffMins As Integer, ByVal IsMobile As Boolean, ByVal IsMobileManual As Boolean, ByVal GPSxTimes100000 As Long, ByVal GPSyTimes100000 As Long, ByVal OptAllow As List(Of OptAllowance.Input))
         Dim obj As ListViewItem
         Dim location As String
 
@@ -360,7 +361,7 @@ Public Class frmAdminClockEdit
         End If
 
         'Keep the details of this time with the item
-        obj.Tag = New clTag(ClockTime, IsAltered, IsClockIn, LocID, RosterHelpers.SelectedDepartment, RosterHelpers.SelectedRole, GPSxTimes100000, GPSyTimes100000, MobileLocation, MobileTimeDiffMins, OptAllow)
+        obj.Tag = New clTag(ClockTime, IsAltered, IsClockIn, LocID, RosterHelpers.SelectedDepartment, RosterHelpers.SelectedRole, GPSxTimes100000, GPSyTimes100000, MobileLocation, MobileTimeDiffMins, IsMobile, IsMobileManual, OptAllow)
 
     End Sub
 
@@ -400,7 +401,15 @@ Public Class frmAdminClockEdit
         'Rebuild the entry from the listed times
         For intItem = 0 To lvwTimes.Items.Count - 1
             clsTag = CType(lvwTimes.Items(intItem).Tag, clTag)
-            clEntry.ClockTimes.Add(New clClockTimes.clClock(clsTag.Time, clsTag.SelectedDept, False, clsTag.IsAltered, clsTag.LocID, clsTag.SelectedRole, clsTag.OptAllow))
+            clsClock = New clClockTimes.clClock(clsTag.Time, clsTag.SelectedDept, False, clsTag.IsAltered, clsTag.LocID, clsTag.SelectedRole, clsTag.OptAllow)
+            clsClock.GPSx = clsTag.GPSxTimes100000 / 100000
+            clsClock.GPSy = clsTag.GPSyTimes100000 / 100000
+            clsClock.MobileManualLocation = clsTag.MobileManualLocation
+            clsClock.MobileTimeDiffMins = clsTag.MobileTimeDiffMins
+            clsClock.IsMobile = clsTag.IsMobile
+            clsClock.IsMobileManual = clsTag.IsMobileManual
+            clEntry.ClockTimes.Add(clsClock)
+            clsClock = Nothing
             clsTag = Nothing
         Next
 
@@ -436,7 +445,7 @@ Public Class frmAdminClockEdit
         dtLastClock = Now
         clLastTime = New clTime
         blnLastClockIn = False
-        blnWithinWindow = ClockPromptHelpers.ClockPromptUtilities.IsWithinClockWindow(True, strEditStaffCode, dtPrevDay, blnLastClockIn, clLastTime, dtLastClock)
+        blnWithinWindow = ClockPromptHelpers.ClockPromptUtilities.IsWithinClockWindow(True, GetSelectedStaffCode(), dtPrevDay, blnLastClockIn, clLastTime, dtLastClock)
         ClockPromptHelpers.ClockPromptUtilities.IsWithinClockWindow(True, strEditStaffCode, AdminClockingDate, False, Nothing, Date.MinValue)
         ' Combines the date left in dtLastClock with the hour and minute left in clLastTime.
         ' Seconds are dropped.
@@ -528,7 +537,7 @@ Public Class frmAdminClockEdit
         'Add the first time
         clsClock = clEntry.ClockTimes(0)
         ' The first row uses the derived blnClockIn, not the stored IsClockIn.
-        AddClockTime(clsClock.Time, clsClock.IsAdded, blnClockIn, clsClock.LocID, clsClock.MobileManualLocation, clsClock.MobileTimeDiffMins, CLng(clsClock.GPSx * 100000), CLng(clsClock.GPSy * 100000), clsClock.OptAllow)
+        AddClockTime(clsClock.Time, clsClock.IsAdded, blnClockIn, clsClock.LocID, clsClock.MobileManualLocation, clsClock.MobileTimeDiffMins, clsClock.IsMobile, clsClock.IsMobileManual, CLng(clsClock.GPSx * 100000), CLng(clsClock.GPSy * 100000), clsClock.OptAllow)
         clsClock = Nothing
 
         'Add the remaining times, alternating clock in and out
@@ -550,14 +559,17 @@ Public Class frmAdminClockEdit
                     RosterHelpers.SelectedRole = clEntry.ClockTimes(intTime - 1).ClockedIntoRole
                 End If
             ElseIf ClockOnHelpers.IsDeptPromptEnabled() Then
-                RosterHelpers.SelectedDepartment = clEntry.ClockTimes(intTime - 1).Department
+                RosterHelpers.SelectedDepartment = clEntry.ClockTimes(intTime).Department
+                If Not blnClockIn Then
+                    RosterHelpers.SelectedDepartment = clEntry.ClockTimes(intTime - 1).Department
+                End If
             Else
                 RosterHelpers.SelectedDepartment = ""
                 RosterHelpers.SelectedRole = ""
             End If
 
             clsClock = clEntry.ClockTimes(intTime)
-            AddClockTime(clsClock.Time, clsClock.IsAdded, clsClock.IsClockIn, clsClock.LocID, clsClock.MobileManualLocation, clsClock.MobileTimeDiffMins, CLng(clsClock.GPSx * 100000), CLng(clsClock.GPSy * 100000), clsClock.OptAllow)
+            AddClockTime(clsClock.Time, clsClock.IsAdded, clsClock.IsClockIn, clsClock.LocID, clsClock.MobileManualLocation, clsClock.MobileTimeDiffMins, clsClock.IsMobile, clsClock.IsMobileManual, CLng(clsClock.GPSx * 100000), CLng(clsClock.GPSy * 100000), clsClock.OptAllow)
             clsClock = Nothing
         Next
 
@@ -599,7 +611,8 @@ Public Class frmAdminClockEdit
             clTime.GPSyTimes100000 = clsTag.GPSyTimes100000
             clTime.IsAdded = clsTag.IsAltered
             clTime.IsClockIn = clsTag.IsClockIn
-            clTime.IsMobile = clTime.IsMobileManual
+            clTime.IsMobile = clsTag.IsMobile
+            clTime.IsMobileManual = clsTag.IsMobileManual
             clTime.LocID = clsTag.LocID
             clTime.MobileManualLocation = clsTag.MobileManualLocation
             clTime.MobileTimeDiffMins = clsTag.MobileTimeDiffMins
@@ -688,6 +701,7 @@ Public Class frmAdminClockEdit
             frm = New frmAdminClockEditTime(Me, True, clsTag.Time, AdminClockingDate, GetSelectedStaffCode())
         End If
         frm.ShowDialog(Me)
+        frm.Dispose()
         clsTag = Nothing
 
     End Sub
@@ -706,11 +720,13 @@ Public Class frmAdminClockEdit
         Public GPSyTimes100000 As Long
         Public MobileManualLocation As String
         Public MobileTimeDiffMins As Integer
+        Public IsMobile As Boolean
+        Public IsMobileManual As Boolean
         Public SelectedRole As String = ""
         Public SelectedDept As String = ""
         Public OptAllow As List(Of OptAllowance.Input)
 
-        Public Sub New(ByVal Time As clTime, ByVal IsAltered As Boolean, ByVal IsClockIn As Boolean, ByVal LocID As Integer, ByVal ChosenDept As String, ByVal ChosenRole As String, ByVal GPSxTimes100000 As Long, ByVal GPSyTimes100000 As Long, ByVal MobileManualLocation As String, ByVal MobileTimeDiffMins As Integer, ByVal OptAllowList As List(Of OptAllowance.Input))
+        Public Sub New(ByVal Time As clTime, ByVal IsAltered As Boolean, ByVal IsClockIn As Boolean, ByVal LocID As Integer, ByVal ChosenDept As String, ByVal ChosenRole As String, ByVal GPSxTimes100000 As Long, ByVal GPSyTimes100000 As Long, ByVal MobileManualLocation As String, ByVal MobileTimeDiffMins As Integer, ByVal IsMobile As Boolean, ByVal IsMobileManual As Boolean, ByVal OptAllowList As List(Of OptAllowance.Input))
             Me.Time = New clTime(Time)
             Me.IsAltered = IsAltered
             Me.IsClockIn = IsClockIn
@@ -719,6 +735,8 @@ Public Class frmAdminClockEdit
             Me.GPSyTimes100000 = GPSyTimes100000
             Me.MobileManualLocation = MobileManualLocation
             Me.MobileTimeDiffMins = MobileTimeDiffMins
+            Me.IsMobile = IsMobile
+            Me.IsMobileManual = IsMobileManual
             If ClockOnHelpers.IsDeptPromptEnabled() Then
                 SelectedDept = ChosenDept
                 If Not ClockOnHelpers.IsRolePromptEnabled() Then
