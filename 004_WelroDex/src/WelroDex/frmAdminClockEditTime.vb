@@ -113,6 +113,7 @@ Public Class frmAdminClockEditTime
             ElseIf Not ClockOnHelpers.IsRolePromptEnabled() Then
                 ' A value whose prompt is off is cleared before the role is resolved.
                 RosterHelpers.SelectedRole = ""
+                If Not ClockOnHelpers.IsDeptPromptEnabled() Then RosterHelpers.SelectedDepartment = ""
             ElseIf Not ClockOnHelpers.IsDeptPromptEnabled() Then
                 RosterHelpers.SelectedDepartment = ""
             End If
