@@ -139,6 +139,10 @@ Partial Public Class frmAdminPrintClock
 
 			End If
 
+			If ct Is Nothing Then
+				Continue For
+			End If
+
 			For ctD As Integer = 6 To 0 Step -1
 				Dim dd = CDate(dt.AddDays(ctD))
 				If Not optAll.Checked AndAlso (dd < CDate(dtpFrom.Value.ToShortDateString) OrElse dd > CDate(dtpTo.Value.ToShortDateString)) Then
