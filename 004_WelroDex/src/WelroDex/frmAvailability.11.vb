@@ -21,16 +21,16 @@ Partial Class frmAvailability
                 If _column = 3 Then
                     'First Record x to datetime saved as string
                     dtx = CDate(x.SubItems(_column).Text)
-                    strx = dtx.ToString("M/d/yyyy")
+                    strx = dtx.ToString("yyyy/MM/dd")
                     'Second record Y to datetime saved as string
                     dty = CDate(y.SubItems(_column).Text)
-                    stry = dty.ToString("M/d/yyyy")
+                    stry = dty.ToString("yyyy/MM/dd")
                     'Prefix both dates with the first column and compare as text
                     strx = x.SubItems(0).Text & " " & strx
                     stry = y.SubItems(0).Text & " " & stry
 
-                    ' Dates are compared as text, so with the same first-column value "10/1/2020"
-                    ' sorts before "9/1/2020".
+                    ' Dates are written year first with padded digits, so with the same first-column
+                    ' value the text order matches the date order.
                     returnVal = strx.CompareTo(stry)
 
                 Else 'All other columns sort by datecompare
