@@ -179,10 +179,10 @@ Partial Public Class frmAvailability
                 str = "Aft: " & Me.FormatTimeText(day.Span.StartTime)
 
             Case modEnums.enmAvailTypes.BETWEEN
-                str = "Between: " & day.Span.StartTime.ToString() & " and " & Me.FormatTimeText(day.Span.EndTime)
+                str = "Between: " & Me.FormatTimeText(day.Span.StartTime) & " and " & Me.FormatTimeText(day.Span.EndTime)
 
             Case modEnums.enmAvailTypes.OUTSIDE
-                str = "Outside: " & Me.FormatTimeText(day.Span.StartTime) & " to " & day.Span.EndTime.ToString()
+                str = "Outside: " & Me.FormatTimeText(day.Span.StartTime) & " to " & Me.FormatTimeText(day.Span.EndTime)
         End Select
 
         Return str
