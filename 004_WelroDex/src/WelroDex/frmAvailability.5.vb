@@ -235,11 +235,11 @@ Partial Public Class frmAvailability
 
         If _comodFiles.GarviDex.FortnightlyRoster Then
             FirstFortStartDate = _comodFiles.SiteSettings.StartDateOfFirstTimesheet
-            ' Precedence gives ((days \ 7) Mod 2) + 1. For example, 10 days gives 1 Mod 2 + 1 = 2.
-            ' Dates before the anchor can give 0, as with -10 days: -1 Mod 2 + 1 = 0.
-            f = CInt(DateDiff(DateInterval.Day, FirstFortStartDate, ThisDate)) \ 7 Mod 2 + 1
+            ' This gives (Floor(days / 7) And 1) + 1. For example, 10 days gives (1 And 1) + 1 = 2.
+            ' Dates before the anchor also give 1 or 2, as with -10 days: (-2 And 1) + 1 = 1.
+            f = (CInt(Math.Floor(DateDiff(DateInterval.Day, FirstFortStartDate, ThisDate) / 7)) And 1) + 1
         Else
-            f = CInt(DateDiff(DateInterval.Day, AvStartDate, ThisDate)) \ 7 Mod 2 + 1
+            f = (CInt(Math.Floor(DateDiff(DateInterval.Day, AvStartDate, ThisDate) / 7)) And 1) + 1
         End If
 
         Return f
