@@ -75,9 +75,10 @@ Namespace WelroDex
                 End If
 
                 ' With no box ticked, both boxes are ticked again so the form matches the list,
-                ' and the two statuses under the pending-approval box are used.
+                ' and the approved status and the two statuses under the pending-approval box are used.
                 If StatusList.Count = 0 Then
                     chkApproved.Checked = True
+                    StatusList.Add(StringTable.StringTable.GetMessageText(23478))
                     chkShowPendingApproval.Checked = True
                     StatusList.Add(StringTable.StringTable.GetMessageText(52322))
                     StatusList.Add(StringTable.StringTable.GetMessageText(52364))
@@ -327,10 +328,11 @@ Namespace WelroDex
 
             Catch ex As Exception
                 grdRequests.EndUpdate()
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
+                Exit Sub
             End Try
 
-            ' Runs outside the Try, so it also runs after a caught failure if dt already held
-            ' rows.
+            ' Runs outside the Try, only after a load that did not fail.
             If dt IsNot Nothing Then
                 If dt.Rows.Count > 0 Then
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(751090), MsgBoxStyle.OkOnly, Nothing)
