@@ -167,7 +167,8 @@ Partial Public Class frmAvailability
 
                                 If UpdateFlag = StringTable.StringTable.GetMessageText(23478) And tmpStatus <> StringTable.StringTable.GetMessageText(688254) Then
                                     _comodFiles.Avail(foreachCount) = _comodMain.Clone(Of clAvailability.Entry)(tmpEntry_)
-                                    tmpAvail.Add(tmpEntry_)
+                                    ' Add stores a copy; tmpEntry_ is set to it so the check below finds this row's entry.
+                                    tmpEntry_ = tmpAvail.Add(tmpEntry_)
                                 ElseIf UpdateFlag = StringTable.StringTable.GetMessageText(23586) Or tmpStatus = StringTable.StringTable.GetMessageText(688254) Then
                                     _comodFiles.Avail.RemoveAt(foreachCount)
                                     tmpHold_Avail.Add(tmpEntry_)
@@ -186,8 +187,8 @@ Partial Public Class frmAvailability
                         If UpdateFlag = StringTable.StringTable.GetMessageText(23586) Then
                             bXMLUpdated = True
                         Else
-                            If tmpStatus <> StringTable.StringTable.GetMessageText(282216) Then
-                                tmpAvail.Clear()
+                            If tmpStatus <> StringTable.StringTable.GetMessageText(282216) AndAlso tmpAvail.Count > 0 AndAlso tmpAvail(tmpAvail.Count - 1) Is tmpEntry_ Then
+                                tmpAvail.RemoveAt(tmpAvail.Count - 1)
                             End If
                             bXMLUpdated = True
                         End If
