@@ -19,7 +19,6 @@ Partial Public Class frmAvailability
         If _calendarForm Is Nothing OrElse _calendarForm.IsDisposed Then
             _calendarForm = New frmAvailabilityCalendar
         End If
-        _calendarForm = New frmAvailabilityCalendar
 
         ' Keys are date-only, so each day has one list and days stay in date order.
         theDates = New SortedList(Of Date, List(Of String))
@@ -44,7 +43,6 @@ Partial Public Class frmAvailability
                     theStaffCode = ""
                 End If
             End If
-            theStaffCode = ""
 
             ' Entries that end before today are skipped; an entry that started earlier but ends
             ' today or later still adds its past days too.
@@ -81,9 +79,9 @@ Partial Public Class frmAvailability
                                 Case modEnums.enmAvailTypes.AFTER
                                     nextBlock = CStr(LookupResource(751310)) & CStr(FormatTimeText(currAvail(dayIdx).Span.StartTime)) & CStr(LookupResource(16844))
                                 Case modEnums.enmAvailTypes.BETWEEN
-                                    nextBlock = CStr(LookupResource(751348)) & currAvail(dayIdx).Span.StartTime.ToString() & CStr(LookupResource(125730)) & CStr(FormatTimeText(currAvail(dayIdx).Span.EndTime)) & CStr(LookupResource(16844))
+                                    nextBlock = CStr(LookupResource(751348)) & CStr(FormatTimeText(currAvail(dayIdx).Span.StartTime)) & CStr(LookupResource(125730)) & CStr(FormatTimeText(currAvail(dayIdx).Span.EndTime)) & CStr(LookupResource(16844))
                                 Case modEnums.enmAvailTypes.OUTSIDE
-                                    nextBlock = CStr(LookupResource(751370)) & currAvail(dayIdx).Span.StartTime.ToString() & CStr(LookupResource(125730)) & CStr(FormatTimeText(currAvail(dayIdx).Span.EndTime)) & CStr(LookupResource(16844))
+                                    nextBlock = CStr(LookupResource(751370)) & CStr(FormatTimeText(currAvail(dayIdx).Span.StartTime)) & CStr(LookupResource(125730)) & CStr(FormatTimeText(currAvail(dayIdx).Span.EndTime)) & CStr(LookupResource(16844))
                                 Case Else
                                     nextBlock = ""
                             End Select
@@ -144,7 +142,7 @@ Partial Public Class frmAvailability
             _accessibleDepartments.Clear()
             checkedTotal = UctComboboxChecklist1.CheckedItems.Count - 1
             For idx As Integer = 0 To checkedTotal
-                If idx <> e.Index OrElse e.Index <> 0 Then
+                If CStr(UctComboboxChecklist1.CheckedItems(idx)) <> CStr(UctComboboxChecklist1.Items(e.Index)) Then
                     If Not _accessibleDepartments.Contains(CStr(UctComboboxChecklist1.CheckedItems(idx))) Then
                         _accessibleDepartments.Add(CStr(UctComboboxChecklist1.CheckedItems(idx)))
                     End If
