@@ -16,8 +16,7 @@ Public Class frmAvailabilityCalendar
     Private StaffNamesOnLeave As New Generic.List(Of String)
 
     ''' <summary>
-    ''' Set only by the first populateLeaveCells call, so later calls redraw this same list rather
-    ''' than a newer one.
+    ''' Set by each populateLeaveCells call, so later redraws use the most recently loaded list.
     ''' </summary>
     Private ListOfLeave As Generic.SortedList(Of DateTime, List(Of String))
 
@@ -67,7 +66,7 @@ Public Class frmAvailabilityCalendar
         Me.LeaveStaffNames = New List(Of String)(7 * 20 - 1) {}
 
         'keep a copy of ListOfDates for recalc purposes
-        If Me.ListOfLeave Is Nothing Then
+        If Me.ListOfLeave IsNot ListOfDates Then
             Me.ListOfLeave = ListOfDates
         End If
 
