@@ -122,8 +122,8 @@ Public Class frmBulkImportPayGroupSelect
 
         'Build The List Of Pay Groups
         Dim PayGroupNames As New List(Of String)
-        ' Collects the names from every award into one list, without duplicates, in the order each
-        ' name first appears. This list is used for the top dropdown.
+        ' Collects the names present in every award into one list, without duplicates, in the order
+        ' each name first appears. This list is used for the top dropdown.
         For y As Integer = 0 To Me.AwardDetails.Count - 1
 
             'Set GroupName
@@ -137,11 +137,18 @@ Public Class frmBulkImportPayGroupSelect
                     PayGroupNames.Add(PayGroupName)
                 End If
 
-                'Check The Pay Group Exists In This Award
-                Dim Found As Boolean = False
-                For w As Integer = 0 To Me.AwardDetails(GroupName).Current.Groups.Count - 1
-                    If Me.AwardDetails(GroupName).Current.Groups(w).Name = PayGroupName Then
-                        Found = True
+                'Check The Pay Group Exists In Every Award
+                Dim Found As Boolean = True
+                For v As Integer = 0 To Me.AwardDetails.Count - 1
+                    Dim InAward As Boolean = False
+                    For w As Integer = 0 To Me.AwardDetails.Values(v).Current.Groups.Count - 1
+                        If Me.AwardDetails.Values(v).Current.Groups(w).Name = PayGroupName Then
+                            InAward = True
+                            Exit For
+                        End If
+                    Next
+                    If InAward = False Then
+                        Found = False
                         Exit For
                     End If
                 Next
