@@ -140,6 +140,7 @@ Partial Public Class frmBulkImport_API
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & ex.Message, MsgBoxStyle.OkOnly, Nothing)
             Me.Close()
+            Return
         End Try
         _importAudit = New clsBulkStaffFileImportAudit(Cloud.Session.modSession.Username, _comodFiles.Access, ofdMain.FileName)
         CanUseBulkImport()
