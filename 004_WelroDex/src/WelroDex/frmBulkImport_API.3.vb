@@ -149,7 +149,7 @@ Partial Public Class frmBulkImport_API
 
                                 'Now change the Pay Rate according to the Award 
 
-                                ApplyPayGroupRates(mNewStaff, mAllowCol, mLineS)
+                                ApplyPayGroupRates(mNewStaff, mAllowCol, mLineS, mNewStaff.BaseHourlyRate)
                                 mStaff.Item(mSiteName).Add(mNewStaff.ExternalPayrollCode & StringTable.StringTable.GetMessageText(4832) & mNewStaff.FirstName & StringTable.StringTable.GetMessageText(4832) & mNewStaff.Surname, mNewStaff)
 
                                 ' Every known alternate rate starts at 0. The loop further down
@@ -257,7 +257,7 @@ Partial Public Class frmBulkImport_API
                                 ' The allowance list passed here is the one built for the most
                                 ' recently created staff record, or an empty list if none has been
                                 ' created yet.
-                                ApplyPayGroupRates(mStaff.Item(mSiteName).Item(mLineS(mEmpIDColumn) & StringTable.StringTable.GetMessageText(4832) & mLineS(mFnameColumn) & StringTable.StringTable.GetMessageText(4832) & mLineS(mSurColumn)), mAllowCol, mLineS)
+                                ApplyPayGroupRates(mStaff.Item(mSiteName).Item(mLineS(mEmpIDColumn) & StringTable.StringTable.GetMessageText(4832) & mLineS(mFnameColumn) & StringTable.StringTable.GetMessageText(4832) & mLineS(mSurColumn)), mAllowCol, mLineS, CDbl(mLineS(mPayRateColumn)))
                                 Call MapRosterColumns(mStaff.Item(mSiteName).Item(mLineS(mEmpIDColumn) & StringTable.StringTable.GetMessageText(4832) & mLineS(mFnameColumn) & StringTable.StringTable.GetMessageText(4832) & mLineS(mSurColumn)), mSiteIndex, mAllowCol, mSiteColumn, mLineS, mAllowance)
                             End If
                         End If
@@ -280,7 +280,7 @@ Partial Public Class frmBulkImport_API
     ''' Applies only when the allowance cell contains the marker text. The pay group is then read
     ''' from the column just after it, so that column must exist on the row.
     ''' </summary>
-    Private Sub ApplyPayGroupRates(ByRef mStaffToAdd As ObsaTo.Core.StaffListItem, ByVal mAllowCol As Integer, ByVal mLineS() As String)
+    Private Sub ApplyPayGroupRates(ByRef mStaffToAdd As ObsaTo.Core.StaffListItem, ByVal mAllowCol As Integer, ByVal mLineS() As String, ByVal mFileRate As Double)
         If mLineS(mAllowCol).Contains(StringTable.StringTable.GetMessageText(319360)) Then
             If Not mLineS(mAllowCol + 1) = StringTable.StringTable.GetMessageText(321338) Then
 
@@ -290,7 +290,7 @@ Partial Public Class frmBulkImport_API
                 If mStaffToAdd.PayGroup.ToUpper.Contains(StringTable.StringTable.GetMessageText(321394)) AndAlso IsRestrictedUser() Then
                     ' The rate passes through Single, so it carries about seven significant digits
                     ' before scaling.
-                    Dim CurrentPayRate As Single = mStaffToAdd.BaseHourlyRate
+                    Dim CurrentPayRate As Single = CSng(mFileRate)
                     Dim mNewRate As Single
                     If mStaffToAdd.PayGroup.ToUpper.Contains(StringTable.StringTable.GetMessageText(321404)) Then
                         ' Worked example: 25.00 × 1.175 = 29.375. Math.Round uses banker's
