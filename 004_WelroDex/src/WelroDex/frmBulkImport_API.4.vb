@@ -187,7 +187,7 @@ Partial Public Class frmBulkImport_API
                                 Exit While
                             End If
                         ElseIf result.Contains("Too Many Requests") Then
-                            Dim waitTime = CInt(CDbl(result.Substring(result.IndexOf("available in about (") + 13, result.Length - result.LastIndexOf("-"))) + 1000)
+                            Dim waitTime = GetRateLimitWait(result)
                             result = ""
                             System.Threading.Thread.Sleep(waitTime)
                         Else
@@ -219,7 +219,7 @@ Partial Public Class frmBulkImport_API
                             Select Case details.gender
                                 Case "male", "Male"
                                     tmpStaff.Gender = "male"
-                                Case "female"
+                                Case "female", "Female"
                                     tmpStaff.Gender = "female"
                                 Case Else
                                     tmpStaff.Gender = "other"
@@ -250,7 +250,7 @@ Partial Public Class frmBulkImport_API
                                     Exit While
                                 End If
                             ElseIf result.Contains("Too Many Requests") Then
-                                Dim waitTime = CInt(CDbl(result.Substring(result.IndexOf("available in about (") + 13, result.Length - result.LastIndexOf("-"))) + 1000)
+                                Dim waitTime = GetRateLimitWait(result)
                                 result = ""
                                 System.Threading.Thread.Sleep(waitTime)
                             Else
@@ -271,7 +271,7 @@ Partial Public Class frmBulkImport_API
                 Next
                 Exit While
             ElseIf result.Contains("Too Many Requests") Then
-                Dim waitTime = CInt(CDbl(result.Substring(result.IndexOf("available in about (") + 13, result.Length - result.LastIndexOf("-"))) + 1000)
+                Dim waitTime = GetRateLimitWait(result)
                 result = ""
                 System.Threading.Thread.Sleep(waitTime)
             Else
@@ -286,6 +286,21 @@ Partial Public Class frmBulkImport_API
 
 
         Return mStaffList
+    End Function
+
+    Private Function GetRateLimitWait(response As String) As Integer
+        Dim mMarker As String = "available in about ("
+        Dim mStart As Integer = response.IndexOf(mMarker)
+        Dim mWait As Double = 0
+        If mStart <> -1 Then
+            mStart += mMarker.Length
+            Dim mEnd As Integer = mStart
+            While mEnd < response.Length AndAlso (Char.IsDigit(response(mEnd)) OrElse response(mEnd) = "."c)
+                mEnd += 1
+            End While
+            Double.TryParse(response.Substring(mStart, mEnd - mStart), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, mWait)
+        End If
+        Return CInt(mWait + 1000)
     End Function
 End Class
 End Namespace
