@@ -141,7 +141,7 @@ Namespace WelroDex
                             payGroupsByBatch.Add(_comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch, _comodFiles.Groups)
                         End If
                         If Not sitePayGroupBatches.ContainsKey(If(_comodFiles.GarviDex.Sites(siteLoopIndex).SiteName = CStr(LookupByIndex(25274)), Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName)) Then
-                            sitePayGroupBatches.Add(_comodFiles.GarviDex.Sites(siteLoopIndex).SiteName, _comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch)
+                            sitePayGroupBatches.Add(If(_comodFiles.GarviDex.Sites(siteLoopIndex).SiteName = CStr(LookupByIndex(25274)), Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName), _comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch)
                         End If
                     End If
                     If _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName <> CStr(LookupByIndex(25274)) Then
@@ -194,7 +194,7 @@ Namespace WelroDex
                         siteIndex = FindSiteIndex(_comodFiles.GarviDex.Sites, siteName)
                         If siteIndex <> -1 Then
                             mainSiteIndex = siteIndex
-                            If _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite <> "" Then
+                            If _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite <> "" AndAlso FindSiteIndex(_comodFiles.GarviDex.Sites, _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite) <> -1 Then
                                 mainSiteIndex = FindSiteIndex(_comodFiles.GarviDex.Sites, _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite)
                             End If
                             payGroupBatch = _comodFiles.GarviDex.Sites(mainSiteIndex).PayGroupBatch
@@ -811,10 +811,13 @@ Namespace WelroDex
 
                                         payrollEmployee = Nothing
 
-                                        ' The row is ticked with the change text only when at
-                                        ' least one field differed. Otherwise it is unticked with
-                                        ' an empty status.
-                                        If rowIsChanged Then
+                                        ' An invalid row keeps its status and the payroll record.
+                                        ' Otherwise the row is ticked with the change text only
+                                        ' when at least one field differed, and is unticked with
+                                        ' an empty status when none did.
+                                        If rowIsInvalid Then
+                                            _importedStaff(siteCode)(staffKey) = _comodMain.BridatoAPIClone(Of StaffListItem)(payrollEmployees.Items(payrollEmployeeIndex))
+                                        ElseIf rowIsChanged Then
                                             newRow(StringTable.StringTable.GetMessageText(322066)) = True
                                             newRow(CStr(LookupByIndex(322082))) = StringTable.StringTable.GetMessageText(320362)
                                             newRow(CStr(LookupByIndex(320738))) = changeDetails
