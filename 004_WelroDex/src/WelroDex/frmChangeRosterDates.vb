@@ -206,12 +206,12 @@ Public Class frmChangeRosterDates
                     oSource = oCurrent
 
                     ' Days before the current period come from the previous roster, and days past
-                    ' index 13 come from the next one.
+                    ' its last index come from the next one.
                     If iOffset + iDay < 0 Then
                         oSource = oPrevious
                     End If
 
-                    If iOffset + iDay > 13 Then
+                    If iOffset + iDay > If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6) Then
                         oSource = oNext
                     End If
 
@@ -245,7 +245,7 @@ Public Class frmChangeRosterDates
 
                     oExtra = New clRoster
 
-                    If mRosterDates(i).AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)).Date > dtNewStart.AddDays(iOffset + i) Then
+                    If mRosterDates(i).AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)).Date > dtNewStart.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)) Then
 
                         dtExtraStart = dtNewStart.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))
 
