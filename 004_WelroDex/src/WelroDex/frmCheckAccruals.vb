@@ -139,11 +139,13 @@ Public Class frmCheckAccruals
 
         ' The print form used depends on whether a capture is in progress.
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            Dim frm As New PayrollPrinting.PrintOptionsForm("", "", "", "", "", pd, False, False, Nothing, Nothing, "", Nothing, False, False, "", False, False, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
-            frm.ShowDialog(Me)
+            Using frm As New PayrollPrinting.PrintOptionsForm("", "", "", "", "", pd, False, False, Nothing, Nothing, "", Nothing, False, False, "", False, False, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
+                frm.ShowDialog(Me)
+            End Using
         Else
-            Dim frm As New RosterPrinting.RosterPrintForm("", "", "", "", "", pd, False, False, Nothing, Nothing, "", Nothing, False, False, "", False, False, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
-            frm.ShowDialog(Me)
+            Using frm As New RosterPrinting.RosterPrintForm("", "", "", "", "", pd, False, False, Nothing, Nothing, "", Nothing, False, False, "", False, False, False, False, Nothing, False, "", "", False, modEnums.enumRosterType.NORMAL_ROSTER)
+                frm.ShowDialog(Me)
+            End Using
         End If
 
     End Sub
