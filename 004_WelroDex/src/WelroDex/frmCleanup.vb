@@ -200,7 +200,7 @@ Public Class frmCleanup
                   AddressOf ThisCleanup.DoCleanup)
         Next
 
-        DT.Startthreads(3)
+        DT.Startthreads(th)
 
 
         ' DoEvents keeps the form repainting and handling UpdateGrid output while the runner
@@ -287,6 +287,12 @@ Public Class frmCleanup
     ''' </summary>
     Sub UpdateGrid(SiteCode As String, Base As clCleanup.cConst.enFiles, SubA As clCleanup.cConst.enFiles, StartTime As Date, EndTime As Date, Doing As Integer, ToDo As Integer, Changed As Integer)
 
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String, clCleanup.cConst.enFiles, clCleanup.cConst.enFiles, Date, Date, Integer, Integer, Integer)(AddressOf UpdateGrid),
+                      SiteCode, Base, SubA, StartTime, EndTime, Doing, ToDo, Changed)
+            Return
+        End If
+
         SyncLock grdProcessing
             Dim g As C1.Win.C1FlexGrid.C1FlexGrid
             g = grdProcessing
@@ -295,6 +301,14 @@ Public Class frmCleanup
             Dim r As C1.Win.C1FlexGrid.Row
 
             g.Redraw = False
+
+            For Each cn As String In New String() {"SiteName", "EndTime"}
+                If g.Cols.Contains(cn) = False Then
+                    Dim InfoCol As C1.Win.C1FlexGrid.Column = g.Cols.Add
+                    InfoCol.Name = cn
+                    InfoCol.Caption = cn
+                End If
+            Next
 
             'Adds the column for this file and sub item if the grid does not have it yet
             If g.Cols.Contains(Base.ToString + "," + SubA.ToString) = False Then
