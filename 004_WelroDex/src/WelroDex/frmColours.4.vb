@@ -60,7 +60,7 @@ Partial Public Class frmColours
                             Msg = Msg & Caption & StringTable.StringTable.GetMessageText(4824)
                         End If
 
-                    Catch ex As MalformedLineException
+                    Catch ex As Exception When TypeOf ex Is MalformedLineException OrElse TypeOf ex Is IndexOutOfRangeException
                         ' The malformed line is reported at once and parsing carries on with the
                         ' next line.
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me,
@@ -84,11 +84,11 @@ Partial Public Class frmColours
             Dim RowG As Integer
             Dim css As Button
 
-            ' Any exception from here on ends the loop without a message, so rows after the
-            ' failing one are not applied.
-            Try
+            ' An exception in a row skips the rest of that row without a message; later rows
+            ' are still applied.
+            For i = 0 To DT.Rows.Count - 1
 
-                For i = 0 To DT.Rows.Count - 1
+                Try
 
                     CellName = DT.Rows(i).Item(LookupTextOne).ToString
                     CellSetting = DT.Rows(i).Item(LookupTextTwo).ToString
@@ -148,11 +148,11 @@ Partial Public Class frmColours
                     css.BackColor = BGColour
                     css.ForeColor = FGColour
 
-                Next
+                Catch ex As Exception
 
-            Catch ex As Exception
+                End Try
 
-            End Try
+            Next
 
         End If
 
