@@ -33,13 +33,16 @@ Partial Public Class frmColours
         For i = 0 To StandardColours.Count - 1
             sTitle = StandardColours(i).Title
             btnMeasure = New Button
-            szText = btnMeasure.CreateGraphics.MeasureString(sTitle, btnMeasure.Font)
+            Using gMeasure As Graphics = btnMeasure.CreateGraphics
+                szText = gMeasure.MeasureString(sTitle, btnMeasure.Font)
+            End Using
             ' Adds 20% margin to the measured text, so a title measuring 150 gives 180; iMaxWidth
             ' never falls below 100.
             iTextWidth = CInt(szText.Width * 1.2)
             btnMeasure.Text = sTitle
             btnMeasure.AutoSize = True
             btnMeasure.AutoSize = False
+            btnMeasure.Dispose()
             iMaxWidth = Math.Max(iTextWidth, iMaxWidth)
         Next
 
