@@ -53,8 +53,8 @@ Public Class frmColoursOT
             btn.SetBounds(75, 23, 128, 23)
             For l2 = 0 To OTColours.Count - 1
                 If OTColours(l2).OTCol = lTitleStrs(l) Then
-                    lck.Checked = True
                     btn.BackColor = Color.FromArgb(OTColours(l2).Colour)
+                    lck.Checked = True
                 End If
             Next
 
