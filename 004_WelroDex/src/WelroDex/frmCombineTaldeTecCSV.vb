@@ -110,7 +110,7 @@ Public Class frmCombineTaldeTecCSV
                     TimesheetFiles.Add(filename)
                 End If
             Else
-                If Not Processedfiles.Contains(fileinf) Then
+                If Not Processedfiles.Exists(Function(p) p.FullName = fileinf.FullName) Then
                     unnamed.Add(fileinf)
                 End If
             End If
@@ -267,9 +267,9 @@ Public Class frmCombineTaldeTecCSV
 
         For Each row In changed
             filepath = CStr(row("newfname"))
-            ' Replace is case-sensitive, so ".CSV" names keep their extension.
-            newname = CStr(row(StringTable.StringTable.GetMessageText(92058)).Replace(".csv", StringTable.StringTable.GetMessageText(258022)))
-            newpath = CStr(row("newfname").Replace(".csv", StringTable.StringTable.GetMessageText(258022)))
+            ' The extension is matched in any case, so ".CSV" names are renamed too.
+            newname = Regex.Replace(CStr(row(StringTable.StringTable.GetMessageText(92058))), "\.csv", Function(m As Match) StringTable.StringTable.GetMessageText(258022), RegexOptions.IgnoreCase)
+            newpath = Regex.Replace(CStr(row("newfname")), "\.csv", Function(m As Match) StringTable.StringTable.GetMessageText(258022), RegexOptions.IgnoreCase)
             Try
                 ' A leftover file with the target name would make the rename fail, so it is
                 ' removed first; failures are ignored.
@@ -280,10 +280,11 @@ Public Class frmCombineTaldeTecCSV
                 ' On a failed rename the source keeps its name and is not recorded as processed.
                 My.Computer.FileSystem.RenameFile(filepath, newname)
                 fileinf = My.Computer.FileSystem.GetFileInfo(newpath)
-                If Not Processedfiles.Contains(fileinf) Then
+                If Not Processedfiles.Exists(Function(p) p.FullName = fileinf.FullName) Then
                     Processedfiles.Add(fileinf)
                 End If
             Catch ex As Exception
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Could not rename: " & filepath & " (" & ex.Message & ")", MsgBoxStyle.OkOnly, Nothing)
             End Try
         Next
 
