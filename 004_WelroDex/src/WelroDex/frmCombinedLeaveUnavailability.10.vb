@@ -36,7 +36,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         End If
 
         ' Walks backwards so that removing a staff entry does not shift entries not yet visited.
-        For B = GetAvailabilityListCount(_availabilityList2.Items) - 1 To 0 Step -1
+        For B = GetAvailabilityListCount(_availabilityList.Items) - 1 To 0 Step -1
             StaffIdx = FindStaffIndex(StaffAPI, CStr(_availabilityList.Items(B).StaffId), True)
             ' A staff id not found in the staff list is treated as terminated.
             If StaffIdx = -1 Then
