@@ -219,6 +219,7 @@ Partial Public Class frmCombinedLeaveUnavailability
     ''' Returns each staff code that has leave in the range with a split count above zero, mapped to
     ''' the distinct days of that leave. It is empty when no entry qualifies. Keys are kept sorted
     ''' by staff code, while each code's days stay in the order the entries were returned.
+    ''' ExcludeStaffCode is left out.
     ''' </summary>
     Public Function GetLeaveCollisions _
        (ByVal FromDate As Date, _
@@ -234,7 +235,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             Dim CollisionDate As Date = LeaveDateList(DateCount).getDateOfLeave.Date
             Dim CollisionStaffCode As String = LeaveDateList(DateCount).getStaffCode
 
-            If LeaveDateList(DateCount).getSplitCount > 0 Then
+            If LeaveDateList(DateCount).getSplitCount > 0 AndAlso Not String.Equals(CollisionStaffCode, ExcludeStaffCode) Then
                 ' A staff code gets a list only when it has an entry that counts, so no code maps
                 ' to an empty list. A Nothing staff code would throw here, because SortedList does
                 ' not accept null keys.

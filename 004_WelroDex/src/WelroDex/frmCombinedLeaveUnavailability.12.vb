@@ -54,7 +54,7 @@ Namespace WelroDex
                                     Dim RequestID As String = CStr(dr(StringTable.StringTable.GetMessageText(67428)))
                                     Dim StaffID As String = CStr(dr(StringTable.StringTable.GetMessageText(67442)))
                                     ' Each request is checked for clashes against existing leave
-                                    ' for the same staff member; only requests with at least one
+                                    ' of other staff members; only requests with at least one
                                     ' clash get an entry.
                                     Dim collisions As SortedList(Of String, List(Of Date)) = GetLeaveCollisions(dtStart, dtEnd, StaffID)
                                     If collisions.Count > 0 Then
