@@ -269,13 +269,14 @@ Namespace WelroDex
                         If btnShowCollisions.Visible AndAlso btnShowCollisions.Tag IsNot Nothing Then
                             Dim shownCollisions As SortedList(Of String, SortedList(Of String, List(Of Date))) = CType(btnShowCollisions.Tag, SortedList(Of String, SortedList(Of String, List(Of Date))))
                             Dim collisionText As String = ""
-                            ' The clash lookup has two levels. The outer key comes from the 514416
-                            ' field and the inner key is the request ID, and both must be present
-                            ' for clash dates to be listed.
-                            If shownCollisions.ContainsKey(CStr(drNew(StringTable.StringTable.GetMessageText(514416)))) AndAlso shownCollisions(CStr(drNew(StringTable.StringTable.GetMessageText(514416)))).ContainsKey(reqID) Then
+                            ' The clash lookup has two levels. The outer key is the request ID, and
+                            ' every clash date stored under it is listed.
+                            If shownCollisions.ContainsKey(reqID) Then
                                 collisionText = StringTable.StringTable.GetMessageText(683212)
-                                For i As Integer = 0 To shownCollisions(CStr(drNew(StringTable.StringTable.GetMessageText(514416))))(reqID).Count - 1
-                                    collisionText = collisionText & Format(shownCollisions(CStr(drNew(StringTable.StringTable.GetMessageText(514416))))(reqID)(i), StringTable.StringTable.GetMessageText(17108)) & StringTable.StringTable.GetMessageText(4832)
+                                For Each clashDates As List(Of Date) In shownCollisions(reqID).Values
+                                    For i As Integer = 0 To clashDates.Count - 1
+                                        collisionText = collisionText & Format(clashDates(i), StringTable.StringTable.GetMessageText(17108)) & StringTable.StringTable.GetMessageText(4832)
+                                    Next
                                 Next
                             End If
                             ms = ms & collisionText
@@ -338,19 +339,16 @@ Namespace WelroDex
 
                         ' DateDiff counts whole days and "/" is floating division, so the result
                         ' keeps a fraction. Example: start on the 1st, end on the 10th gives 9
-                        ' days, and 1 + 9/7 = 2.2857 weeks.
-                        Dim weeks As Double = 1 + DateDiff(DateInterval.Day, CDate(dra(StringTable.StringTable.GetMessageText(67464))), CDate(dra(StringTable.StringTable.GetMessageText(67484)))) / 7
-                        ' This text uses the fractional weeks value with format 683642, not the
-                        ' rounded count.
-                        If CInt(weeks) > 0 Then
-                            durationText = durationText & StringTable.StringTable.GetMessageText(683626) & weeks.ToString(StringTable.StringTable.GetMessageText(683642)) & StringTable.StringTable.GetMessageText(683652)
+                        ' days, and (1 + 9)/7 = 1.4286 weeks.
+                        Dim weeks As Double = (1 + DateDiff(DateInterval.Day, CDate(dra(StringTable.StringTable.GetMessageText(67464))), CDate(dra(StringTable.StringTable.GetMessageText(67484))))) / 7
+                        ' This text uses the whole weeks count with format 683642.
+                        If Int(weeks) > 0 Then
+                            durationText = durationText & StringTable.StringTable.GetMessageText(683626) & Int(weeks).ToString(StringTable.StringTable.GetMessageText(683642)) & StringTable.StringTable.GetMessageText(683652)
                         End If
-                        ' CInt rounds to nearest rather than truncating. In the example
-                        ' CInt(2.2857) = 2, so days = 0.2857 * 7 = 2.0. With a fraction above .5,
-                        ' CInt rounds up, days comes out negative and no days text is added.
-                        Dim days As Single = CSng((weeks - CInt(weeks)) * 7)
+                        ' Int truncates. In the example Int(1.4286) = 1, so days = 0.4286 * 7 = 3.0.
+                        Dim days As Single = CSng((weeks - Int(weeks)) * 7)
                         If days > 0 Then
-                            If CInt(weeks) > 0 Then
+                            If Int(weeks) > 0 Then
                                 durationText = durationText & StringTable.StringTable.GetMessageText(526726)
                             Else
                                 durationText = durationText & StringTable.StringTable.GetMessageText(683626)
@@ -433,9 +431,9 @@ Namespace WelroDex
                         If availEntries IsNot Nothing AndAlso availEntries.Count > 0 Then
                             Dim currentText As String = ""
                             For i As Integer = 0 To availEntries.Count - 1
-                                ' Only entries whose end date is not before the current moment are
+                                ' Only entries whose end date is not before today are
                                 ' considered.
-                                If Date.Compare(availEntries(i).EndDate.Date, Now) >= 0 Then
+                                If Date.Compare(availEntries(i).EndDate.Date, Now.Date) >= 0 Then
                                     ' An entry is listed only when the request's date range fully
                                     ' covers it. Dates are read late-bound through CallByName on
                                     ' the stored values.
