@@ -121,9 +121,10 @@ Partial Public Class frmCombinedLeaveUnavailability
             ' During a capture it runs directly behind a waiting overlay instead.
             If Not AppSettings.ControlHelpers.CaptureInProgress Then
                 Dim worker As ThreadStart = Sub() DoloadRequestsGrid(ShowIfAny, LoadCurrent)
-                Dim frmProgress As Form = New ProgressDlg("Checking leave requests", worker, True)
-                Helpers2.SkinModule.SkinFormAndFitScreen(frmProgress, True)
-                CType(frmProgress, ProgressDlg).ShowDialog()
+                Using frmProgress As Form = New ProgressDlg("Checking leave requests", worker, True)
+                    Helpers2.SkinModule.SkinFormAndFitScreen(frmProgress, True)
+                    CType(frmProgress, ProgressDlg).ShowDialog()
+                End Using
             Else
                 Using overlay As New AppSettings.ControlHelpers.WaitingOverlay(Me)
                     DoloadRequestsGrid(ShowIfAny, LoadCurrent)
