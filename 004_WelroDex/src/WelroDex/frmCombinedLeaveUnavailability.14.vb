@@ -99,6 +99,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         AnyGrid = CType(sender, C1FlexGrid)
         Me.Cursor = Cursors.WaitCursor
+        Try
         ocg = AnyGrid
         nRow = ocg.Row
         nCol = ocg.Col
@@ -123,8 +124,12 @@ Partial Public Class frmCombinedLeaveUnavailability
             End If
 
             oFB = New FolderBrowserDialog
-            If oFB.ShowDialog() <> DialogResult.OK Then Exit Sub
-            sPath = oFB.SelectedPath
+            Try
+                If oFB.ShowDialog() <> DialogResult.OK Then Exit Sub
+                sPath = oFB.SelectedPath
+            Finally
+                oFB.Dispose()
+            End Try
 
             sAttachFileText = AnyGrid.Rows(AnyGrid.Row)(StringTable.StringTable.GetMessageText(272256)).ToString()
             sAttachLink = CStr(AnyGrid(AnyGrid.Row, StringTable.StringTable.GetMessageText(178570)))
@@ -194,7 +199,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                 End While
                 ClearSelectedRows(ogAvailability, 0)
                 ogAvailability.Select(crTemp, True)
-                ogAvailability.ShowCell(nRow1, 0)
+                ogAvailability.ShowCell(crTemp.r1, 0)
             End If
             ogAvailability.Redraw = True
             ogAvailability = Nothing
@@ -221,7 +226,9 @@ Partial Public Class frmCombinedLeaveUnavailability
         End If
 
         ocg = Nothing
-        Me.Cursor = Cursors.Default
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
 
     End Sub
 
