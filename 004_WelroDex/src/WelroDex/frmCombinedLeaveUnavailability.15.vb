@@ -113,7 +113,7 @@ Partial Public Class frmCombinedLeaveUnavailability
                                 ' these are not times.
                                 Dim Parts As String() = FullText.Replace(StringTable.StringTable.GetMessageText(16838), "").Replace(StringTable.StringTable.GetMessageText(16844), "").Split(" "c)
                                 FromTime = Parts(1)
-                                If Parts.Length > 2 Then
+                                If Parts.Length > 3 Then
                                     ToTime = Parts(3)
                                 Else
                                     ToTime = FromTime
@@ -165,6 +165,8 @@ Partial Public Class frmCombinedLeaveUnavailability
         If Not AllAvs.IsCopyMode Then
             LoadRequestsGrid(True, True)
         End If
+
+        AllAvs.Dispose()
 
         _gridsReady = True
 
