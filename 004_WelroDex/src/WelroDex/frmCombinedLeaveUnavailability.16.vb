@@ -204,6 +204,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         If Not frm.IsDisposed Then
             frm.ShowDialog(Me)
         End If
+        frm.Dispose()
 
         grd = Nothing
     End Sub
