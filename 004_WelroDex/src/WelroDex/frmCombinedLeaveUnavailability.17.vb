@@ -97,6 +97,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 		End If
 
 		Editor.ShowDialog(Me)
+		Editor.Dispose()
 
 	End Sub
 
@@ -228,6 +229,9 @@ Partial Public Class frmCombinedLeaveUnavailability
 			screenSize = New Rectangle(New Point(0, 0), _calMain.Parent.Size)
 		End If
 
+		If _printBitmap IsNot Nothing Then
+			_printBitmap.Dispose()
+		End If
 		_printBitmap = New Bitmap(screenSize.Size.Width, screenSize.Size.Height)
 		If AppSettings.ControlHelpers.CaptureInProgress Then
 			_calMain.Parent.DrawToBitmap(_printBitmap, screenSize)
@@ -243,6 +247,8 @@ Partial Public Class frmCombinedLeaveUnavailability
 		PrintPreview.WindowState = FormWindowState.Maximized
 		PrintPreview.Document = RptDocument
 		PrintPreview.ShowDialog()
+		PrintPreview.Dispose()
+		RptDocument.Dispose()
 
 		Me.WindowState = Restore
 	End Sub
