@@ -112,8 +112,9 @@ Partial Public Class frmCombinedLeaveUnavailability
                 PerformApprove()
             End Using
         Else
-            Dim Approve As New ProgressDlg(CStr(LookupString(686748)), AddressOf PerformApprove, False)
-            Approve.ShowDialog()
+            Using Approve As New ProgressDlg(CStr(LookupString(686748)), AddressOf PerformApprove, False)
+                Approve.ShowDialog()
+            End Using
         End If
 
         butApprove.Enabled = True
