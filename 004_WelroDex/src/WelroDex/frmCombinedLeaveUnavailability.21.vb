@@ -78,9 +78,9 @@ Partial Public Class frmCombinedLeaveUnavailability
                         Change = True
                     Else
                         If EditThisNeed <> CStr(LookupString(282216)) Then
-                            ' This clears every entry queued by earlier rows in this call, not
-                            ' only this row's entry.
-                            aList.Clear()
+                            ' This drops only this row's entry, the last one queued; entries
+                            ' queued by earlier rows in this call stay.
+                            aList.RemoveAt(aList.Count - 1)
                         End If
 
                         Dim AddedToStaff As Boolean = False
@@ -176,6 +176,7 @@ Partial Public Class frmCombinedLeaveUnavailability
             Dim f As Form = New ProgressDlg(CStr(LookupString(687742)), AddressOf PortalLeaveCallbacks.Instance.RunBatchCommandsFirst, True)
             Helpers2.SkinModule.SkinFormAndFitScreen(f, True)
             CType(f, ProgressDlg).ShowDialog()
+            f.Dispose()
         End If
 
         ' Both grids are reloaded even when nothing was sent.
