@@ -114,10 +114,10 @@ Partial Public Class frmCombinedLeaveUnavailability
             lastName = CStr(grdStaffOnLeave.Rows(grdStaffOnLeave.Row + 1)("Employee ID"))
         End If
 
-        ' xdte1 starts at year 2000 and xdte2 at year 1000, so the first dated row sets both the
-        ' minimum and the maximum.
+        ' xdte1 starts at the latest possible date and xdte2 at year 1000, so the first dated row
+        ' sets both the minimum and the maximum.
         xdte3 = CDate("01/01/1000")
-        xdte1 = xdte3.AddYears(1000)
+        xdte1 = Date.MaxValue
         xdte2 = CDate("01/01/1000")
 
         isNode = grdStaffOnLeave.Rows(hti.Row).IsNode
