@@ -170,6 +170,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         oFrm.Size = New Size(iWidth, CInt(Me.Size.Height * 0.8))
 
         oFrm.ShowDialog(Me)
+        oFrm.Dispose()
 
     End Sub
 
