@@ -110,10 +110,10 @@ Partial Public Class frmCombinedLeaveUnavailability
                             End If
                         End If
                         ' When nothing changed, including when the leave date has no day in the
-                        ' roster, the source roster is written back as both source and modified
-                        ' copy.
+                        ' roster, the source and modified copies are written back as they were
+                        ' read.
                         If Not Modified Then
-                            WriteRoster(Me, FDate, SourceR, SourceR, False, StaffAPI, ApiSourceR, ApiSourceR, FileErrors, True, True, True)
+                            WriteRoster(Me, FDate, SourceR, ModifiedR, False, StaffAPI, ApiSourceR, ApiModifiedR, FileErrors, True, True, True)
                         End If
                     End If
                 End If
