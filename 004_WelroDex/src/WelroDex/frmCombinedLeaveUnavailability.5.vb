@@ -193,6 +193,7 @@ Namespace WelroDex
             ' is 0.
             If CallByName(CallByName(leaveForm, CStr(Global.StringTable.StringTable.GetMessageText(217208)), CallType.Get), CStr(Global.StringTable.StringTable.GetMessageText(29330)), CallType.Get) = 0 Then
                 MessageBox.modMessageBox.Show(Me, CStr(LookupString(681680)), CStr(LookupString(681770)), MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                CType(leaveForm, IDisposable).Dispose()
                 Exit Sub
             End If
             If leaveForm.ShowDialog(Me) = DialogResult.OK Then
@@ -202,6 +203,7 @@ Namespace WelroDex
                 ReadLeaveAndAvailability(True)
                 ApplyFilters()
             End If
+            CType(leaveForm, IDisposable).Dispose()
             leaveForm = Nothing
         End Sub
 
