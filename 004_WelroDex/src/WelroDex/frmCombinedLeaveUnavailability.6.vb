@@ -36,7 +36,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         Dim dayText As String
 
         ' entries ending before the cut-off date are skipped, unless all are shown
-        cutOffDate = If(chkShowAll.Checked, New Date(2000, 1, 1), GetCurrentDateTime())
+        cutOffDate = If(chkShowAll.Checked, New Date(2000, 1, 1), GetCurrentDateTime().Date)
 
         currentEntry = entry
 
@@ -52,7 +52,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         ' The end-date check applies only when not all entries are shown. The fortnightly columns
         ' above are made visible even when the entry is then skipped here.
-        If Not chkShowAll.Checked AndAlso currentEntry.EndDate <= cutOffDate Then
+        If Not chkShowAll.Checked AndAlso currentEntry.EndDate < cutOffDate Then
             currentEntry = Nothing
             Exit Sub
         End If
