@@ -239,8 +239,8 @@ Public Class frmCompareClock
         Rows = New List(Of StaffWeekRow)
 
         ' A second-week selection starts at day 7, so only the chosen week of the fortnight is
-        ' reported. Fortnightly timesheets run to day 13.
-        For iDay = If(bSecondWeek, 7, 0) To If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)
+        ' reported. A second-week selection runs to day 13.
+        For iDay = If(bSecondWeek, 7, 0) To If(bSecondWeek, 13, 6)
             For iRow = 0 To Timesheet.Rows.Count - 1
                 StartText = ""
                 ClockStartText = ""
