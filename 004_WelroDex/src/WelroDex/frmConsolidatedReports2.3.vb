@@ -63,9 +63,8 @@ Partial Public Class frmConsolidatedReports2
         mnuPayroll.Visible = _comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau Or _comodFiles.Access.IsSystemEngineer
 
         Dim AllowTimesheets As Boolean = False
-        ' Users is indexed with LoggedInUserIndex before any check for a negative index, so it
-        ' must be valid unless the user is a system engineer.
-        AllowTimesheets = _comodFiles.Access.IsSystemEngineer OrElse HasUserPermission(_comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex), enumUserPerm.SEE_FINANCIALS) OrElse IsUserAdmin(_comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex))
+        ' Users is indexed with LoggedInUserIndex only when the index is not negative.
+        AllowTimesheets = _comodFiles.Access.IsSystemEngineer OrElse (_comodFiles.Access.LoggedInUserIndex >= 0 AndAlso (HasUserPermission(_comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex), enumUserPerm.SEE_FINANCIALS) OrElse IsUserAdmin(_comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex))))
 
         ' Admins and system engineers already pass above, and a negative index means no logged-in
         ' user, so only ordinary users get these extra checks.
