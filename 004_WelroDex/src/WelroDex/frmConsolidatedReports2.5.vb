@@ -12,11 +12,11 @@ Partial Public Class frmConsolidatedReports2
         If FormName <> "" Then
             Try
                 ' The first dot-separated part of FormName is swapped for this assembly's name,
-                ' with dots turned to underscores, so that Type.GetType can find the form in the
-                ' running assembly.
+                ' with dots turned to underscores, or put in front of a name without a dot, so
+                ' that Type.GetType can find the form in the running assembly.
                 Dim strQuery1 As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name.Replace(".", "_")
                 Dim strQuery As String = FormName.Split("."c)(0)
-                FormName = FormName.Replace(strQuery, strQuery1)
+                If FormName.Contains(".") Then FormName = FormName.Replace(strQuery, strQuery1) Else FormName = strQuery1 & "." & FormName
 
                 ' R is late-bound, so CustomReportId and Go are looked up at run time, and a form
                 ' lacking them throws into the Catch.
@@ -113,8 +113,8 @@ Partial Public Class frmConsolidatedReports2
                 End Try
 
             Case Else
-                ' This is a substring test on the joined text, not a lookup of whole names.
-                If "user11,user12".Contains(WelroDex.Cloud.Session.modSession.Username) Then
+                ' This is a lookup of whole names in the list.
+                If Array.IndexOf("user11,user12".Split(","c), WelroDex.Cloud.Session.modSession.Username) >= 0 Then
                     Try
                         Dim CRN As New clCustomReportsList.clCustomReport
 
