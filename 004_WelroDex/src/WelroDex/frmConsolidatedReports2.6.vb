@@ -235,7 +235,7 @@ Partial Public Class frmConsolidatedReports2
             Dim jShowit As Boolean = False Or mnuitem.DropDownItems.Count = 0
 
             For Each yob As Object In mnuitem.DropDownItems
-                If Showthis(CType(yob, ToolStripMenuItem)) Then
+                If TypeOf yob Is ToolStripMenuItem AndAlso Showthis(CType(yob, ToolStripMenuItem)) Then
                     jShowit = True
                 End If
             Next
