@@ -284,7 +284,7 @@ Partial Public Class frmConsolidatedReports2
             If itemText.Contains(" [") AndAlso itemText.Contains("]") Then
                 Dim s As Integer = InStrRev(itemText, " [") + 1
                 Dim em As Integer = InStrRev(itemText, "]") - 1
-                str2 = Trim(Mid(itemText, s, em - s + 1))
+                str2 = Trim(Mid(itemText, s + 1, em - s))
 
                 ' s is one past the space of the last " [", so s - 2 keeps only the name before
                 ' it.
