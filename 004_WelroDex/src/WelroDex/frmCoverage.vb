@@ -105,7 +105,7 @@ Public Class frmCoverage
 
         'Add department coverage
         Dim s As clPrintData.SectionDetail = New clPrintData.SectionDetail( _
-            "Department Coverage" & mPeriodEnd.ToString("(dd-MMM-yyyy"), _
+            "Department Coverage (" & mTs.ToString("dd-MMM-yyyy") & ")", _
             20, 28, 100, False)
 
         'HEADING COLUMNS
