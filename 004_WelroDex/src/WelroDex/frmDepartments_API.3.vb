@@ -253,7 +253,7 @@ Partial Public Class frmDepartments_API
 
         If (Me.IsDirty) Then
             ' DefaultButton2 makes No the default, and any answer but Yes keeps the form open.
-            If (MessageDialogs.MessageBoxCompat.ShowMessage(Me, (""), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, Nothing) <> DialogResult.Yes) Then
+            If (MessageDialogs.MessageBoxCompat.ShowMessage(Me, (""), MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, Nothing) <> DialogResult.Yes) Then
                 Return
             End If
         End If
