@@ -87,7 +87,7 @@ Partial Public Class frmDepartments_API
 
                     parallelMyobJob = ""
                     If Me.IncludeParallelMyobColumn Then
-                        parallelMyobJob = item.SubItems(2).Text
+                        parallelMyobJob = item.SubItems(If(Me.IncludeMyobJobColumn, 2, 1)).Text
                     End If
 
                     ratio = 0
@@ -218,6 +218,7 @@ Partial Public Class frmDepartments_API
         End If
 
 
+        Try
         With dlgNewDept
             .ShowDialog(Me)
             ' Cancelling leaves the listview and the grid unchanged.
@@ -269,6 +270,9 @@ Partial Public Class frmDepartments_API
 
 
         End With
+        Finally
+            dlgNewDept.Dispose()
+        End Try
     End Sub
 
 #End Region
