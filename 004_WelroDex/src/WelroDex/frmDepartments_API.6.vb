@@ -5,6 +5,8 @@ Partial Public Class frmDepartments_API
     Private Sub DeleteDepartmentClick(sender As Object, e As EventArgs)
         Dim _tempString As String = ""
 
+        If Me.lvwDepartments.SelectedIndices.Count = 0 Then Exit Sub
+
         'Check there are not any employees using this department.
 
         For intRow = Me.fgMain.Rows.Fixed To Me.fgMain.Rows.Count - 1
@@ -101,6 +103,7 @@ Partial Public Class frmDepartments_API
             End If
         End If
 
+        Try
         _newDepartmentForm.ShowDialog(Me)
 
         ' A cancelled dialog leaves the list unchanged.
@@ -113,7 +116,7 @@ Partial Public Class frmDepartments_API
         End If
 
         If IncludeParallelMyobColumn = True Then
-            Me.lvwDepartments.SelectedItems(0).SubItems(1).Text = _newDepartmentForm.ParallelMYOBJob
+            Me.lvwDepartments.SelectedItems(0).SubItems(If(IncludeMyobJobColumn = True, 2, 1)).Text = _newDepartmentForm.ParallelMYOBJob
         End If
 
         'Find the ratio and maximum hours columns by their header text.
@@ -148,6 +151,9 @@ Partial Public Class frmDepartments_API
 
         Me.lvwDepartments.SelectedItems(0).BackColor = _newDepartmentForm.BackColour
         Me.lvwDepartments.SelectedItems(0).ForeColor = _newDepartmentForm.ForeColour
+        Finally
+            _newDepartmentForm.Dispose()
+        End Try
 
     End Sub
 
