@@ -135,9 +135,10 @@ Partial Public Class frmDepartments_API
         sf = CSng(bmpDept.Width / bmpDept.Height)            'Not used, but may be useful
         'The whole image is scaled to fit the square and centred on a white background
         bmpNewImage = New Bitmap(ImageSize, ImageSize)
-        With Graphics.FromImage(bmpNewImage)
+        Using gr As Graphics = Graphics.FromImage(bmpNewImage)
+        With gr
             ' The white fill shows in the bands left by a non-square image.
-            .FillRectangle(New SolidBrush(Color.White), New Rectangle(New Point(0, 0), New Size(ImageSize, ImageSize)))
+            .FillRectangle(Brushes.White, New Rectangle(New Point(0, 0), New Size(ImageSize, ImageSize)))
             Dim s1 As Single = CSng(bmpDept.Width / ImageSize)
             Dim s2 As Single = CSng(bmpDept.Height / ImageSize)
             Dim s3 As Single = Math.Max(s1, s2)
@@ -148,6 +149,8 @@ Partial Public Class frmDepartments_API
             Dim newSize As SizeF = New SizeF(bmpDept.Width / s3, bmpDept.Height / s3)
             .DrawImage(bmpDept, New RectangleF(newLocation, newSize))
         End With
+        End Using
+        bmpDept.Dispose()
 
         pbDept.Image = bmpNewImage      'Display the new image
 
@@ -155,6 +158,7 @@ Partial Public Class frmDepartments_API
         BASE64Image = Utils.ConvertImageToBase64String(bmpNewImage, ".PNG")      'All images are converted to PNG to preserve graphic type 
 
         'find the index of the selected department in the DepartmentFiles object
+        If lvwDepartments.SelectedItems.Count = 0 Then Exit Sub
         I = _comodFiles.Depts.IndexOf(lvwDepartments.SelectedItems(0).Text)
         ' If the department is not found, the picture is shown but nothing is stored for it.
         If I = -1 Then
@@ -166,7 +170,11 @@ Partial Public Class frmDepartments_API
     Private Sub ClearDeptImage(sender As System.Object, e As System.EventArgs)
         Dim I As Integer         'Index to department image array
         'find the index of the selected department in the DepartmentFiles object
-        I = _comodFiles.Depts.IndexOf(lvwDepartments.SelectedItems(0).Text)
+        If lvwDepartments.SelectedItems.Count = 0 Then
+            I = -1
+        Else
+            I = _comodFiles.Depts.IndexOf(lvwDepartments.SelectedItems(0).Text)
+        End If
         If I <> -1 Then
             ' An empty string marks the department as having no image.
             _comodFiles.Depts.Items(I).Image64bit = ""
