@@ -80,9 +80,12 @@ Public Class frmDeptSelection
             Me.ResumeLayout()
         End If
 
-        ' OK depends on how many names were passed in, not on what is ticked, so with none passed
-        ' in it stays disabled.
-        btnOk.Enabled = _displayedDepartments.Count > 0
+        ' OK depends on what is ticked, and follows the ticks as they change.
+        btnOk.Enabled = lvDepts.CheckedItems.Count > 0
+    End Sub
+
+    Private Sub lvDepts_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs) Handles lvDepts.ItemChecked
+        btnOk.Enabled = lvDepts.CheckedItems.Count > 0
     End Sub
 
     Public Sub MakeSelectedDepartments()
