@@ -105,7 +105,7 @@ Partial Public Class frmEmailRoster
             ' dropped. It then gets neither a text line nor a placeholder event.
             If _comodFiles.GarviDex.Custom.SuppressNoShiftWhenEmailingRoster AndAlso RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 If mHours.Rows(rowNum).Days(CalendarStartDate).RosterSplits Is Nothing OrElse mHours.Rows(rowNum).Days(CalendarStartDate).RosterSplits.Count = 0 Then
-                    If rosterDate.AddDays(CalendarStartDate) > Now.Date Then
+                    If rosterDate.AddDays(CalendarStartDate - emailColumn) > Now.Date Then
                         Continue For
                     End If
                 End If
