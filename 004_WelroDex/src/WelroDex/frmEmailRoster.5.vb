@@ -235,6 +235,8 @@ Partial Public Class frmEmailRoster
 
             SendPushNotificationRosterPublished(modSession.Username, FromDate, _comodFiles.GarviDex.FortnightlyRoster, FirstDayPublished, RosterPushWhat.Staff, PushStaff)
 
+        Else
+            Return False
         End If
 
         Return True
