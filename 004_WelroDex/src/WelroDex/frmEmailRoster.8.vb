@@ -67,7 +67,9 @@ Partial Public Class frmEmailRoster
         Dim docname As String
         Dim nameParts() As String
 
-        pnlAttachments.Controls.Clear()
+        Do While pnlAttachments.Controls.Count > 0
+            pnlAttachments.Controls(0).Dispose()
+        Loop
         pnlAttachments.BackColor = Color.White
 
         For i = 0 To _attachmentPaths.Count - 1
@@ -200,11 +202,11 @@ Partial Public Class frmEmailRoster
 
         ChangedRoster = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(sStartDate, NewNewRoster)
 
-        GenericXmlSerializer.SerializeObject(Of clRoster.clDay())(CurrentRoster.rawDays)
-        GenericXmlSerializer.SerializeObject(Of clRoster.clDay())(ChangedRoster.rawDays)
+        Dim sCurrentDays As String = GenericXmlSerializer.SerializeObject(Of clRoster.clDay())(CurrentRoster.rawDays)
+        Dim sChangedDays As String = GenericXmlSerializer.SerializeObject(Of clRoster.clDay())(ChangedRoster.rawDays)
 
-        ' Only the start dates are compared; the day contents do not affect the result.
-        Return (CurrentRoster.RosterStartDate <> ChangedRoster.RosterStartDate)
+        ' The start dates and the serialized day contents are both compared.
+        Return (CurrentRoster.RosterStartDate <> ChangedRoster.RosterStartDate) OrElse (sCurrentDays <> sChangedDays)
     End Function
 
 #End Region 'Pane 1
@@ -256,7 +258,7 @@ Partial Public Class frmEmailRoster
 
                 For i As Integer = 1 To _comodFiles.LocOpts.MyEmailAddress.Split(";"c).Length - 1
                     If _comodFiles.LocOpts.MyEmailAddress.Split(";"c)(i).Trim <> s Then
-                        If i > 1 Then
+                        If ccList <> "" Then
                             ccList &= ";"
                         End If
                         ccList &= _comodFiles.LocOpts.MyEmailAddress.Split(";"c)(i).Trim
