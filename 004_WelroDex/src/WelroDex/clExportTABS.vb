@@ -267,7 +267,7 @@ Public Class clExportTABS
                     If _comodFiles.StaffAPI IsNot Nothing Then
                         If GarviDex.ShowDepartmentsSeparatelyOnTimesheet OrElse PayrollFormat = enmPayrollFormat.WAGELINK_DEPARTMENT_XMLS OrElse PayrollFormat = enmPayrollFormat.XML_DEPARTMENTS Then
                             APIStaffIdx = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(_comodFiles.StaffAPI, stfUse(StaffIdx).Code, True)
-                            DepartmentList = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDepartments(_comodFiles.StaffAPI.Items(APIStaffIdx), SiteCode)
+                            If APIStaffIdx <> -1 Then DepartmentList = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDepartments(_comodFiles.StaffAPI.Items(APIStaffIdx), SiteCode)
                         End If
                     End If
                 Else
@@ -862,7 +862,7 @@ Public Class clExportTABS
                     ' With departments off or empty, the name is blanked so minutes are gathered
                     ' across all departments. A caller-chosen department from the centrally
                     ' controlled path is kept.
-                    If Not SiteDepts.Use OrElse SiteDepts.Items.Count = 0 Then
+                    If SiteDepts Is Nothing OrElse Not SiteDepts.Use OrElse SiteDepts.Items.Count = 0 Then
                         If Not IsMultipleDepts Then DepartmentList(DeptListIdx) = ""
                     End If
 
@@ -924,7 +924,7 @@ Public Class clExportTABS
                                         End If
 
                                         If PayrollFormat = enmPayrollFormat.WAGELINK_DEPARTMENT_XMLS OrElse PayrollFormat = enmPayrollFormat.XML_DEPARTMENTS Then
-                                            If SiteDepts.Items.ContainsKey(DepartmentList(DeptListIdx)) Then
+                                            If SiteDepts IsNot Nothing AndAlso SiteDepts.Items.ContainsKey(DepartmentList(DeptListIdx)) Then
                                                 Dim DeptJob As String = If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob)
                                                 ' When the job code contains this marker text, only
                                                 ' the part after the first tab is written. Such a
@@ -943,7 +943,7 @@ Public Class clExportTABS
                                             Else
                                                 s2 = s2 & Txt.GetMessageText(182592) & TABSLocationID & Txt.GetMessageText(182624)
                                             End If
-                                        ElseIf SiteGarviDex.ShowDepartmentsSeparatelyOnTimesheet AndAlso SiteDepts.Use Then
+                                        ElseIf SiteGarviDex.ShowDepartmentsSeparatelyOnTimesheet AndAlso SiteDepts IsNot Nothing AndAlso SiteDepts.Use Then
                                             If SiteDepts.Items.ContainsKey(DepartmentList(DeptListIdx)) Then
                                                 s2 = s2 & Txt.GetMessageText(182592) & If(DoingParallelPayruns, SiteDepts.Items(DepartmentList(DeptListIdx)).ParallelJobCode, SiteDepts.Items(DepartmentList(DeptListIdx)).MYOBJob) & Txt.GetMessageText(182624)
                                             Else
@@ -1014,7 +1014,7 @@ Public Class clExportTABS
 
                     ' With departments not in use, only the first list entry is exported for this
                     ' staff member.
-                    If Not SiteDepts.Use Then Exit For
+                    If SiteDepts Is Nothing OrElse Not SiteDepts.Use Then Exit For
                 End If
             Next
 
