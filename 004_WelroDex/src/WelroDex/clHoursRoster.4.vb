@@ -80,7 +80,8 @@ Namespace WelroDex
                                     strPosDepartmentX = _settings.Departments.IndexOf(strDepartmentX)
                                     strPosDepartmentY = _settings.Departments.IndexOf(strDepartmentY)
 
-                                    Return strPosDepartmentX.CompareTo(strPosDepartmentY)
+                                    If strPosDepartmentX <> strPosDepartmentY Then Return strPosDepartmentX.CompareTo(strPosDepartmentY)
+                                    Return String.Compare(strDepartmentX, strDepartmentY)
                                 Else
                                     ' String.Compare uses the current culture, so the order can
                                     ' vary with the machine's locale.

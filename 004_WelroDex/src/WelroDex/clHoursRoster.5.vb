@@ -83,12 +83,12 @@ Partial Public Class clHoursRoster
                     If sDepartment1 <> sDepartment2 Then
                         ' In custom order, departments are ranked by their position in
                         ' _settings.Departments. A department not in that list gets -1 and sorts
-                        ' before every listed one. Two unlisted departments compare equal and get
-                        ' no name tie-break.
+                        ' before every listed one. Two unlisted departments are ordered by name.
                         If _flagValue Then
                             iDeptIndex1 = _settings.Departments.IndexOf(row1.DepartmentForFirstRosteredSplit())
                             iDeptIndex2 = _settings.Departments.IndexOf(row2.DepartmentForFirstRosteredSplit())
                             iResult = iDeptIndex1.CompareTo(iDeptIndex2)
+                            If iResult = 0 Then iResult = String.Compare(sDepartment1, sDepartment2)
                         Else
                             ' String.Compare here is culture-sensitive and case-sensitive.
                             iResult = String.Compare(sDepartment1, sDepartment2)
