@@ -48,4 +48,23 @@ Public Class AccrualImportTests
         End Try
     End Sub
 
+    ''' <summary>A Micropay balances file is dated at the end of the last timesheet processed, as the form passes it, not today.</summary>
+    <Fact>
+    Public Sub MicropayBalancesAreDatedAtTheEndOfTheLastTimesheetProcessed()
+        Dim file As String = Path.GetTempFileName
+        Try
+            ' The default layout: site, first name, surname, staff id, ..., available (12), accrued (13).
+            IO.File.WriteAllLines(file, {"Site,First,Last,Staff,4,5,6,7,8,9,10,11,Available,Accrued",
+                                         "harbourcafe,Ann,Lee,E100,,,,,,,,,38.5,76"})
+            Dim errorMsg As String = ""
+            Dim sites = New clImportAccruals().ReadMicropay(False, file, New Date(2025, 3, 9), errorMsg)
+            Assert.Equal("", errorMsg)
+            Dim balance = sites.Single.AccrualInfo.Single.Accrual(0)
+            Assert.Equal(76.0, balance.Hours)
+            Assert.Equal(New Date(2025, 3, 9, 23, 59, 59), balance.DateAccrued)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

@@ -758,4 +758,30 @@ Public Class PayrollExportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The PAYPAC file as ExportHelpers.ExportPaypac writes it, for a timesheet with hours in a column
+    ''' that the pay group in use no longer holds: that column is left out and the others are written.
+    ''' </summary>
+    <Fact>
+    Public Sub PaypacSkipsAColumnThatThePayGroupNoLongerHolds()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            Dim sub1 = Submitted(dir, staff, 0, 0, 450, 1, 1, 60)
+            Dim pgs As New Core.PayGroups
+            pgs.Current.Columns.Add(New Core.PayGroup.Column With {.Name = "Ord", .Mult = 1})
+            pgs.Current.Groups.Add(New Core.Group With {.Name = "Casual"})
+            _comodFiles.Groups = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.ConvertToOldPayGroupsFormat(pgs)
+
+            Assert.True(New clExportPAYPAC().WriteFile(Nothing, "harbourcafe", New List(Of clGarviDexSettings.clDepartment), WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(staff), dir, Monday, sub1, True, True, False, New Core.CustomisedAward))
+
+            Dim lines = File.ReadAllLines(Path.Combine(dir, "paypac.txt")).Skip(2).ToArray
+            Assert.Equal(1, lines.Length)
+            Assert.EndsWith(vbTab & "7.50" & vbTab & "U", lines(0))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class
