@@ -42,7 +42,7 @@ Partial Public Class frmLeave
             Dim sStaffCode As String = lstLeaveDates(iLoop).getStaffCode
 
             'if Staff has leave split against leave on this date they have a collision check
-            If lstLeaveDates(iLoop).getSplitCount > 0 Then
+            If lstLeaveDates(iLoop).getSplitCount > 0 AndAlso Not String.Equals(sStaffCode, ExcludeStaffCode) Then
                 ' Results are keyed by staff code, and each date is listed once per staff. For
                 ' example, two split entries for the same staff on the same day give one date.
                 If Not Ret.ContainsKey(sStaffCode) Then Ret.Add(sStaffCode, New List(Of Date))
