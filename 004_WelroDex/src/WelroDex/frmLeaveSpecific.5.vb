@@ -111,7 +111,7 @@ Partial Public Class frmLeaveSpecific
                         End If
                         ' Also runs when the leave date has no day in the roster.
                         If Not RosterChanged Then
-                            _comodSerialise.WriteRoster(Me, StartDate, aRoster, aRoster, False, _comodFiles.StaffAPI, aRosterAPI, aRosterAPI, cROSTER, True, True, True)
+                            _comodSerialise.WriteRoster(Me, StartDate, aRoster, aRoster2, False, _comodFiles.StaffAPI, aRosterAPI, aRosterAPI2, cROSTER, True, True, True)
                         End If
                     End If
 
