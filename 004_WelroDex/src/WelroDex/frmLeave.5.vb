@@ -91,7 +91,7 @@ Partial Public Class frmLeave
         StaffDate = CDate(CStr(LookupObjectByIndex(688704)))
         ' dt1 starts far ahead and dt2 starts at the base date. The scan narrows them to the
         ' earliest and latest dates in the block.
-        dt1 = StaffDate.AddYears(1000)
+        dt1 = Date.MaxValue
         dt2 = CDate(CStr(LookupObjectByIndex(688704)))
 
         r = grdStaff.FindRow(DateVal, 0, 0, False, True, False)
