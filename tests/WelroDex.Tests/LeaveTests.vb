@@ -70,6 +70,21 @@ Public Class LeaveTests
         Assert.Equal(modEnums.enmAvailTypes.ANY_TIME, back.rawDays(2).AvailabilityType)
     End Sub
 
+    ''' <summary>Jobs 15 and 34: a leave request's collisions list other staff on leave those days, not the requester's own leave.</summary>
+    <Fact>
+    Public Sub LeaveRequestCollisionsLeaveOutTheRequestersOwnLeave()
+        _comodMain.gLeaveDates = New clsLeaveDates
+        _comodMain.gLeaveDates.addLeaveDate(LeaveDay("7", Monday, "9-17 Annual"))
+        _comodMain.gLeaveDates.addLeaveDate(LeaveDay("8", Monday.AddDays(1), "9-17 Annual"))
+        For Each t In {GetType(frmCombinedLeaveUnavailability), GetType(frmLeave)}
+            Dim frm = Runtime.Serialization.FormatterServices.GetUninitializedObject(t)
+            GC.SuppressFinalize(frm)
+            Dim hits = CType(Member(frm, "GetLeaveCollisions", Monday, Monday.AddDays(6), "7"), SortedList(Of String, List(Of Date)))
+            Assert.Equal({"8"}, hits.Keys)
+            Assert.Equal({Monday.AddDays(1)}, hits("8"))
+        Next
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>A local holiday counts as a public holiday; a public one stands without the local list.</summary>
