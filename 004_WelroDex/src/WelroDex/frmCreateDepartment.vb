@@ -167,7 +167,7 @@ Public Class frmCreateDepartment
             If ShowMYOBJob Then
                 If UsingXero(False) Then
                     ' The list keeps the main code in sub-item 1 and the parallel code in sub-item
-                    ' 2.
+                    ' 2, or in sub-item 1 when the main code is not shown.
                     cboXeroTrack.Text = mSiteList.SelectedItems(0).SubItems(1).Text
                 Else
                     txtMYOBJob.Text = mSiteList.SelectedItems(0).SubItems(1).Text
@@ -175,9 +175,9 @@ Public Class frmCreateDepartment
             End If
             If ShowMYOBJobParallel Then
                 If UsingXero(True) Then
-                    cboXeroTrackParallel.Text = mSiteList.SelectedItems(0).SubItems(2).Text
+                    cboXeroTrackParallel.Text = mSiteList.SelectedItems(0).SubItems(If(ShowMYOBJob, 2, 1)).Text
                 Else
-                    txtMYOBJobParallel.Text = mSiteList.SelectedItems(0).SubItems(2).Text
+                    txtMYOBJobParallel.Text = mSiteList.SelectedItems(0).SubItems(If(ShowMYOBJob, 2, 1)).Text
                 End If
             End If
             ' Applies to the main export whatever ShowMYOBJob is, and replaces any title set
