@@ -14,7 +14,9 @@ Partial Public Class frmNewLookMessageCentre
 
     Public Sub LoadAttachments()
         Dim fName As String
-        PnlAttachments.Controls.Clear()
+        Do While PnlAttachments.Controls.Count > 0
+            PnlAttachments.Controls(0).Dispose()
+        Loop
         PnlAttachments.BackColor = Color.White
         For ii = 0 To _attachmentPaths.Count - 1
             fName = _attachmentPaths(ii)

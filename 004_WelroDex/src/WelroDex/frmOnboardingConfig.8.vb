@@ -125,7 +125,9 @@ Partial Public Class frmOnboardingConfig
         Dim lblAttach As LinkLabel
         Dim imgDel As PictureBox
 
-        pnlAttachments.Controls.Clear()
+        Do While pnlAttachments.Controls.Count > 0
+            pnlAttachments.Controls(0).Dispose()
+        Loop
         pnlAttachments.BackColor = Color.White
         ' _files must be set before this runs.
         AttchCount = _files.Count - 1

@@ -82,7 +82,9 @@ Public Class frmOnboardingEmailPreview
     ''' the list.
     ''' </summary>
     Public Sub LoadAttachments()
-        pnlAttachments.Controls.Clear()
+        Do While pnlAttachments.Controls.Count > 0
+            pnlAttachments.Controls(0).Dispose()
+        Loop
         pnlAttachments.BackColor = Color.White
         For i As Integer = 0 To EmailAttachments.Count - 1
             Dim FName As String = EmailAttachments.Item(i)
