@@ -400,6 +400,7 @@ Friend Partial Class DepartmentSetupForm
             frmCreate = New frmCreateDepartment(Me.lvwDepartments, False, False, GetCategoryNames(), GetParallelCategoryNames(), True, GarviDex.RunningParallelPayrolls)
         End If
 
+        Try
         frmCreate.ShowDialog(Me)
 
         If frmCreate.Cancelled Then Exit Sub
@@ -419,6 +420,9 @@ Friend Partial Class DepartmentSetupForm
 
         End If
 
+        Finally
+            frmCreate.Dispose()
+        End Try
 
     End Sub
 
@@ -463,6 +467,7 @@ Friend Partial Class DepartmentSetupForm
             frmEdit = New frmCreateDepartment(Me.lvwDepartments, True, False, GetCategoryNames(), GetParallelCategoryNames(), True, GarviDex.RunningParallelPayrolls)
         End If
 
+        Try
         frmEdit.ShowDialog(Me)
 
         If frmEdit.Cancelled Then Exit Sub
@@ -496,6 +501,9 @@ Friend Partial Class DepartmentSetupForm
                 lvwDepartments.SelectedItems(0).SubItems(lngcolMaxHours).Text = CStr(frmEdit.MaxHours)
             End If
         End If
+        Finally
+            frmEdit.Dispose()
+        End Try
 
     End Sub
     Private Sub btnDepartmentDelete_Click(sender As System.Object, e As System.EventArgs) Handles btnDepartmentDelete.Click
