@@ -108,6 +108,27 @@ Public Class PrintPublishTests
                 End Sub)
     End Sub
 
+    ''' <summary>Job 10: when a roster is published to the portal by department and the roster named none, the departments dialog lets the user confirm the departments ticked.</summary>
+    <Fact>
+    Public Sub PortalPublishDepartmentsDialogConfirmsTheTickedOnes()
+        Settings()
+        _comodFiles.Depts.Use = True
+        _comodFiles.Depts.Add("Bar", "B1", "", 1, 0)
+        _comodFiles.Access = New clAccess
+        _comodFiles.Access.Users.Add(New clAccess.User("ann@harbour.test", "pw"))
+        _comodFiles.Access.ForceLoggedInUserIndex(0)
+        Using f As New frmDeptSelection(New List(Of String))
+            f.Show()
+            Application.DoEvents()
+            Dim ok = CType(Member(f, "btnOk"), Button)
+            Assert.False(ok.Enabled)
+            CType(Member(f, "lvDepts"), ListView).Items(0).Checked = True
+            Assert.True(ok.Enabled)
+            ok.PerformClick()
+            Assert.Equal({"Bar"}, f.SelectedDepartments)
+        End Using
+    End Sub
+
     ''' <summary>Job 11: the emailed roster (clHoursRoster, as frmEmailRoster fills it) gives the member's shift as a calendar event and its times in the message, and goes out for the departments chosen.</summary>
     <Fact>
     Public Sub EmailedRosterCarriesTheShiftAsACalendarEvent()

@@ -166,6 +166,35 @@ Public Class SettingsTests
                 End Sub)
     End Sub
 
+    ''' <summary>Job 40: saving the departments form with the parallel payroll's job column shown and the main job column not keeps each department's parallel job.</summary>
+    <Fact>
+    Public Sub DepartmentsParallelJobIsSavedWithoutTheMainJobColumn()
+        WithApi(Sub(api)
+                    _comodMain.BridaToAPIv2_0 = api
+                    Cloud.Session.modSession.Username = Cafe
+                    _comodFiles.GarviDex = New clGarviDexSettings With {.DepartmentOption = modEnums.enmDeptOptions.ALLOW_SETUP_AT_SITE}
+                    _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = Cafe})
+                    _comodFiles.GlobalSettings = New clGlobalSettings
+                    _comodFiles.Depts = New clDepartments
+                    Try
+                        Using f As New frmDepartments_API
+                            Dim t = GetType(frmDepartments_API)
+                            t.GetField("terminalSettings", All).SetValue(f, New Core.UserSettings)
+                            t.GetField("AllStaff", All).SetValue(f, New Core.StaffList)
+                            t.GetField("DisplayedStaff", All).SetValue(f, New Core.StaffList)
+                            t.GetField("IncludeParallelMyobColumn", All).SetValue(f, True)
+                            f.lvwDepartments.Items.Add("Kitchen").SubItems.Add("P7")
+                            ' With the form, the staff write that follows the departments stops on hidden text (as in StaffTests).
+                            Dim stopped = Record.Exception(Sub() Member(f, "SyncDepartmentsToSettings"))
+                            If stopped IsNot Nothing Then Assert.Contains("WriteStaffAPI2_0", stopped.InnerException.StackTrace)
+                        End Using
+                        Assert.Equal({"Kitchen", "", "P7"}, {_comodFiles.Depts.Items(0).Name, _comodFiles.Depts.Items(0).MYOBJob, _comodFiles.Depts.Items(0).ParallelMYOBJob})
+                    Finally
+                        _comodMain.BridaToAPIv2_0 = Nothing
+                    End Try
+                End Sub)
+    End Sub
+
     ''' <summary>Job 44: the mobile clock's proximity check (site point, metres, by role) and a role's point are saved to the API and read back.</summary>
     <Fact>
     Public Sub MobileProximitySettingsAreSavedAndReadBack()
