@@ -530,8 +530,8 @@ Public Module modAPIAwardCollatedRowv2_0
                             For j As Integer = 0 To Columns.Count - 1
                                 ' Manual-column minutes are added by position j in Columns. This
                                 ' assumes the split's column keys line up with that list, and it
-                                ' only happens when the earlier split has columns.
-                                If Columns(j).IsManual AndAlso ShiftSplits(i - 1).TSColumns.Count > 0 Then ShiftSplits(i - 1).TSColumns(j).MinsNoSpanTimes1000 += ShiftSplits(i).TSColumns(j).MinsNoSpanTimes1000
+                                ' only happens when either split has columns.
+                                If Columns(j).IsManual AndAlso (ShiftSplits(i - 1).TSColumns.Count > 0 OrElse ShiftSplits(i).TSColumns.Count > 0) Then ShiftSplits(i - 1).TSColumns(j).MinsNoSpanTimes1000 += ShiftSplits(i).TSColumns(j).MinsNoSpanTimes1000
                             Next
                             ShiftSplits.RemoveAt(i)
                         End If

@@ -285,7 +285,7 @@ Namespace WelroDex.TimesheetUtilsv2_0._Shift
                         ' TSColumns is read by the same index as Columns. Only manual columns have
                         ' their minutes added; other columns keep the earlier split's values.
                         For ii = 0 To Columns.Count - 1
-                            If Columns(ii).IsManual AndAlso Splits(i - 1).TSColumns.Count > 0 Then
+                            If Columns(ii).IsManual AndAlso (Splits(i - 1).TSColumns.Count > 0 OrElse Splits(i).TSColumns.Count > 0) Then
                                 Splits(i - 1).TSColumns(ii).MinsNoSpanTimes1000 += Splits(i).TSColumns(ii).MinsNoSpanTimes1000
                             End If
                         Next
