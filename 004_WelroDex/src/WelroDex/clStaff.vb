@@ -660,7 +660,7 @@ Namespace WelroDex
                 Continue For
             End If
             If RemoveInvalidCharacters Then
-                sVal = System.Text.RegularExpressions.Regex.Replace(sVal, "[^a-z]", "")
+                sVal = System.Text.RegularExpressions.Regex.Replace(sVal.ToLower, "[^a-z]", "")
             End If
             If sVal.Length <= TrimLength Then
 
