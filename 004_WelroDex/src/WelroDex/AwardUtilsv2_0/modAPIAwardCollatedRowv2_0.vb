@@ -898,9 +898,9 @@ Public Module modAPIAwardCollatedRowv2_0
                         ' and compared with StartsAfter on OnDate. A match marks the whole shift
                         ' as OT.
                         If ThisShift.EntireShift.StartTime.Date < OnDate.Date Then
-                            If ThisShift.EntireShift.StartTime.AddDays(1) > tempDate Then OTMinutes = MarkSplitsOTBetween(OnDate, ActuallyDoMarking, ThisShift.EntireShift.StartTime, ThisShift.EntireShift.EndTime, SplitsToProcess, False, False, OptAllowLookup)
+                            If ThisShift.EntireShift.StartTime.AddDays(1) > tempDate Then OTMinutes = If(ActuallyDoMarking, OTMinutes, 0) + MarkSplitsOTBetween(OnDate, ActuallyDoMarking, ThisShift.EntireShift.StartTime, ThisShift.EntireShift.EndTime, SplitsToProcess, False, False, OptAllowLookup)
                         ElseIf ThisShift.EntireShift.StartTime > tempDate Then
-                            OTMinutes = MarkSplitsOTBetween(OnDate, ActuallyDoMarking, StartTime, EndTime, SplitsToProcess, False, False, OptAllowLookup)
+                            OTMinutes = If(ActuallyDoMarking, OTMinutes, 0) + MarkSplitsOTBetween(OnDate, ActuallyDoMarking, StartTime, EndTime, SplitsToProcess, False, False, OptAllowLookup)
                         End If
                     End If
 
@@ -950,7 +950,7 @@ Public Module modAPIAwardCollatedRowv2_0
 
                 'mark as OverTime if no break has been taken after the x time
                 If AfterMinutesNoBreak > 0 AndAlso Shift IsNot Nothing Then
-                    For i As Integer = 0 To Shift.Splits.Count - 1
+                    For i As Integer = Shift.Splits.Count - 1 To 0 Step -1
                         If Shift.Splits(i).IsOT = False Then
                             Dim MinsAfterNoBreak As Integer = (Shift.Splits(i).EndTime - Shift.Splits(i).StartTime).TotalMinutes - AfterMinutesNoBreak
                             If MinsAfterNoBreak > 0 Then
@@ -1156,9 +1156,9 @@ Public Module modAPIAwardCollatedRowv2_0
                                     End If
                                 Else
                                     Dim InMinimumTimeMinutes As Integer = modAPITimesheetv2_0.OverlapMinutes(s.StartTime, s.EndTime, MinimumTime, MaximumTime)
-                                    ' In this-day mode, the next-day overlap is taken off the
-                                    ' window overlap.
-                                    If NextDayMinutes > 0 Then InMinimumTimeMinutes -= NextDayMinutes
+                                    ' In this-day mode, the part of the window overlap past
+                                    ' midnight is taken off.
+                                    If NextDayMinutes > 0 AndAlso MaximumTime > OnDate.AddDays(1).Date Then InMinimumTimeMinutes -= modAPITimesheetv2_0.OverlapMinutes(s.StartTime, s.EndTime, OnDate.AddDays(1).Date, MaximumTime)
                                     If InMinimumTimeMinutes > 0 Then
                                         Dim InMinimumTimeMinutesStart As Date = MinimumTime
                                         ' The OT part starts at whichever is later, the window
