@@ -164,6 +164,7 @@ Namespace RosterPrinting2
             ' In by-department blocks the per-day share is further split across the departments.
             If byDepartment AndAlso departments.Count > 0 Then
                 spreadPerDay /= departments.Count
+                spreadLastDay /= departments.Count
             End If
             For budgetDay = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
                 daySpread = spreadPerDay

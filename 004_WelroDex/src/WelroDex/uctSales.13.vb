@@ -145,10 +145,11 @@ Namespace WelroDex
             ' Single rounding. With 100 weekly, 100 - 6 * 14.2857 = 14.2858. When the amount is 0,
             ' both values are 0.
             dSpreadLastDay = CSng(_comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets - dSpreadPerDay * IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
-            ' Only the per-day share is divided between departments. The last-day value and the
-            ' week total added below keep the whole amount.
+            ' The per-day share and the last-day value are divided between departments. The week
+            ' total added below keeps the whole amount.
             If mbSplitSales AndAlso sDepts.Count > 0 Then
                 dSpreadPerDay /= sDepts.Count
+                dSpreadLastDay /= sDepts.Count
             End If
             For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
                 Dim dSpread As Single = dSpreadPerDay
