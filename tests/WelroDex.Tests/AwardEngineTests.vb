@@ -159,6 +159,20 @@ Public Class AwardEngineTests
 
     ' ---- the rules ----
 
+    ''' <summary>A split running past midnight gets the overtime of a window that ends before midnight (the timesheet's own day).</summary>
+    <Fact>
+    Public Sub OvertimeOfAWindowEndingBeforeMidnightIsKeptInASplitRunningPastIt()
+        Dim day As New clSubmitted.clDay
+        day.PaidSplits.Add(New clSubmitted.clPaidSplit(New clPeriod(New clTime(20, 0), New clTime(26, 0))))
+        Dim beforeTrim As Integer = 0
+
+        Dim ot = day.MarkSplitsOT(True, True, modEnums.enmApplicTimeTypes.BETWEEN, New clPeriod(New clTime(18, 0), New clTime(22, 0)), -1, Nothing, Nothing, beforeTrim, 0,
+                                  False, Nothing, modEnums.enmBreakdownFlag.ALL_SPLITS, True, False, False, False)
+
+        Assert.Equal(120, ot)
+        Assert.Equal(120, day.PaidSplits.Where(Function(s) s.IsOT).Sum(Function(s) s.Span.Minutes))
+    End Sub
+
     ''' <summary>A roster split over the start of a worked piece leaves only the piece's tail to fill.</summary>
     <Fact>
     Public Sub ARosterSplitOverlappingTheStartOfAWorkedPieceLeavesItsTail()

@@ -87,6 +87,17 @@ Public Class LeaveTests
 
     ' ---- rules ----
 
+    ''' <summary>Timesheet accruals: the top-up comes once, at the start, and a year's weeks only after a year of work.</summary>
+    <Fact>
+    Public Sub LeaveAccruesOnlyForTheStartAndForAYearWorked()
+        Dim ts As New clSubmitted
+        Dim topUp As New clGroups.clAccrual With {.Basis = modEnums.enmAccrualBasis.top_up_days_each_year_worked, .Minutes = 2280}
+        Assert.Empty(ts.GetAPIAccrualInfo("7", True, New Date(2020, 6, 10), Core.State.NSW, 38, Nothing, "Casual", topUp, Monday, Monday.AddDays(13), False))
+        Dim weeks As New clGroups.clAccrual With {.Basis = modEnums.enmAccrualBasis.state_based_accrue_weeks_per_year_worked}
+        weeks.StateWeeks(Core.State.NSW) = 4
+        Assert.Empty(ts.GetAPIAccrualInfo("7", True, Monday.AddDays(2), Core.State.NSW, 38, Nothing, "Casual", weeks, Monday, Monday.AddDays(13), False))
+    End Sub
+
     ''' <summary>A local holiday counts as a public holiday; a public one stands without the local list.</summary>
     <Fact>
     Public Sub LocalHolidayIsAPublicHolidayToo()

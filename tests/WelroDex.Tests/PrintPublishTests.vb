@@ -129,6 +129,22 @@ Public Class PrintPublishTests
         End Using
     End Sub
 
+    ''' <summary>Publish changes, first publication counted as a change: a member only in the unpublished roster before is no change; the published one's shifts are.</summary>
+    <Fact>
+    Public Sub FirstPublicationReportsOnlyTheShiftsItPublishes()
+        Dim before As New Core.Roster(Monday, Monday.AddDays(6)), published As New Core.Roster(Monday, Monday.AddDays(6))
+        For d = 0 To 6
+            published.Days(Monday.AddDays(d)).Published = True
+        Next
+        before.Days(Monday).Shifts.Add(Shift("2", 0, 9, 17))
+        published.Days(Monday).Shifts.Add(Shift("1", 0, 9, 17))
+
+        Dim helper As New clRosterPublishHelper(Cafe, New Core.StaffList, False, before, published, True, New List(Of String))
+
+        Assert.True(helper.HasChangedShifts())
+        Assert.Equal({"1"}, helper.ChangedShifts.Keys)
+    End Sub
+
     ''' <summary>Job 11: the emailed roster (clHoursRoster, as frmEmailRoster fills it) gives the member's shift as a calendar event and its times in the message, and goes out for the departments chosen.</summary>
     <Fact>
     Public Sub EmailedRosterCarriesTheShiftAsACalendarEvent()
