@@ -213,12 +213,11 @@ Namespace WelroDex
             ' AvStartDate is ignored in this branch.
             If _comodFiles.GarviDex.FortnightlyRoster Then
                 StartDateOfVeryFirstWeek = _comodFiles.SiteSettings.StartDateOfFirstTimesheet
-                ' VB evaluates \ before Mod, so this is ((days \ 7) Mod 2) + 1. For example, 10
-                ' days gives 1 \ 7... more precisely 10 \ 7 = 1, so week 2, and 17 days gives 2,
-                ' so week 1. The result is 1 or 2 for dates on or after the start.
-                Return CInt(DateDiff(DateInterval.Day, StartDateOfVeryFirstWeek, ThisDate)) \ 7 Mod 2 + 1
+                ' This gives (Floor(days / 7) And 1) + 1. For example, 10 days gives week 2 and 17
+                ' days week 1. Dates before the start also give 1 or 2.
+                Return (CInt(Math.Floor(DateDiff(DateInterval.Day, StartDateOfVeryFirstWeek, ThisDate) / 7)) And 1) + 1
             Else
-                Return CInt(DateDiff(DateInterval.Day, AvStartDate, ThisDate)) \ 7 Mod 2 + 1
+                Return (CInt(Math.Floor(DateDiff(DateInterval.Day, AvStartDate, ThisDate) / 7)) And 1) + 1
             End If
         End Function
     End Class

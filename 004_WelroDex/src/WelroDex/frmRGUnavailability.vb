@@ -683,8 +683,8 @@ Public Class frmRGUnavailability
     End Sub
 
     ''' <summary>
-    ''' Returns 1 or 2 for the week of a two-week cycle that ThisDate falls in, for dates on or
-    ''' after the anchor. The anchor is the first timesheet start under a fortnightly roster,
+    ''' Returns 1 or 2 for the week of a two-week cycle that ThisDate falls in, also for dates
+    ''' before the anchor. The anchor is the first timesheet start under a fortnightly roster,
     ''' otherwise the entry's own start date.
     ''' </summary>
     Public Function GetRosterWeekForDate(ByVal AvStartDate As Date, ByVal ThisDate As DateTime) As Integer
@@ -692,13 +692,13 @@ Public Class frmRGUnavailability
         Dim Startdate As DateTime, CurrentDate As Date
         If _comodFiles.GarviDex.FortnightlyRoster Then
             Startdate = _comodFiles.SiteSettings.StartDateOfFirstTimesheet
-            ' \ binds tighter than Mod, so whole weeks are counted first and then taken odd or
-            ' even. For example, 10 days gives 10 \ 7 = 1, then 1 Mod 2 = 1, then + 1 = 2.
-            Return CInt(DateDiff(DateInterval.Day, Startdate, ThisDate)) \ 7 Mod 2 + 1
+            ' Whole weeks are counted down to the earlier week and then taken odd or even. For
+            ' example, 10 days gives Floor(10 / 7) = 1, then 1 And 1 = 1, then + 1 = 2.
+            Return (CInt(Math.Floor(DateDiff(DateInterval.Day, Startdate, ThisDate) / 7)) And 1) + 1
         Else
             CurrentDate = AvStartDate
         End If
-        Return CInt(DateDiff(DateInterval.Day, CurrentDate, ThisDate)) \ 7 Mod 2 + 1
+        Return (CInt(Math.Floor(DateDiff(DateInterval.Day, CurrentDate, ThisDate) / 7)) And 1) + 1
 
     End Function
 

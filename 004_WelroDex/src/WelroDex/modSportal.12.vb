@@ -130,10 +130,9 @@ Partial Public Module modSportal
             weekNumber = StringResources2.StringTable.GetMessageText(50742)
             If _comodFiles.GarviDex.FortnightlyRoster Then
                 firstTimesheetDate = _comodFiles.SiteSettings.StartDateOfFirstTimesheet
-                ' \ binds tighter than Mod, so this is (days \ 7) Mod 2, plus 1 below. For
-                ' example, 10 days gives week 2 and 15 days gives week 1. A start 8 to 14 days
-                ' before the first timesheet gives -1 Mod 2 = -1, so the week becomes 0.
-                fortnightWeek = CInt(DateDiff(DateInterval.Day, firstTimesheetDate, entry.StartDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) \ 7 Mod 2
+                ' This is Floor(days / 7) And 1, plus 1 below. For example, 10 days gives week 2
+                ' and 15 days gives week 1. A start before the first timesheet also gives 1 or 2.
+                fortnightWeek = CInt(Math.Floor(DateDiff(DateInterval.Day, firstTimesheetDate, entry.StartDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) / 7)) And 1
                 fortnightWeek += 1
                 weekNumber = fortnightWeek.ToString()
             Else

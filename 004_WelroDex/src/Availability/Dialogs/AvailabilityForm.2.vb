@@ -109,8 +109,8 @@ Partial Friend Class AvailabilityForm
     End Sub
 
     ''' <summary>
-    ''' Returns the week of a two-week cycle as 1 or 2, for dates on or after the reference date.
-    ''' Example: 9 days after gives (9 \ 7) Mod 2 + 1 = 2, and 15 days after gives 1.
+    ''' Returns the week of a two-week cycle as 1 or 2, also for dates before the reference date.
+    ''' Example: 9 days after gives (Floor(9 / 7) And 1) + 1 = 2, and 15 days after gives 1.
     ''' </summary>
     Public Function GetWeekIndex(dt As Date) As Integer
         Dim tst As Date, dte As Date
@@ -121,14 +121,14 @@ Partial Friend Class AvailabilityForm
         If _comodFiles.GarviDex.FortnightlyRoster Then
             tst = _comodFiles.SiteSettings.StartDateOfFirstTimesheet
 
-            sd = ((CInt(DateDiff(DateInterval.Day, tst, dt)) \ 7) Mod 2) + 1
+            sd = (CInt(Math.Floor(DateDiff(DateInterval.Day, tst, dt) / 7)) And 1) + 1
             Return sd
         Else
             ' The time part is dropped so the whole-day difference does not depend on the time of
             ' day.
             dte = (dteStart.Value).Date
 
-            sd = ((CInt(DateDiff(DateInterval.Day, dte, dt)) \ 7) Mod 2) + 1
+            sd = (CInt(Math.Floor(DateDiff(DateInterval.Day, dte, dt) / 7)) And 1) + 1
             Return sd
         End If
     End Function
