@@ -133,4 +133,21 @@ Public Class StaffTests
         Assert.Equal(8.0F, AccrualUtilsv2_0.modAPIAccrualv2_0.GetHoursAtEndOfDay(False, Date.MinValue, accrual, New clGroups.clPayGroup, New Date(2025, 3, 5), adjusts))
     End Sub
 
+    ''' <summary>Bulk staff import: the pay group chosen for every row (frmBulkImportPayGroupSelect's top list) offers only groups that every site's award has.</summary>
+    <Fact>
+    Public Sub BulkImportOffersForEveryRowOnlyPayGroupsOfEveryAward()
+        Dim awards As New SortedList(Of String, clGroups)
+        For Each award In {({"B1", "Casual", "Full Time"}), ({"B2", "Casual"})}
+            Dim g As New clGroups
+            For Each name In award.Skip(1)
+                g.Current.Groups.Add(New clGroups.clGroup With {.Name = name})
+            Next
+            awards.Add(award(0), g)
+        Next
+        Using f As New frmBulkImportPayGroupSelect(True, New SortedList(Of String, SortedList(Of String, Core.StaffListItem)), awards, New SortedList(Of String, String), New List(Of String))
+            Member(f, "frmChangeStaffPayGroup_Load")
+            Assert.Equal({"", "Casual"}, CType(Member(f, "cbPayGroups"), ComboBox).Items.Cast(Of String))
+        End Using
+    End Sub
+
 End Class
