@@ -28,6 +28,7 @@ Partial Public Class clsSkin2
             ' Width - 1 and Height - 1 keep the right and bottom edges inside the form, where they
             ' can be drawn.
             e.Graphics.DrawRectangle(bs, New Rectangle(0, 0, sender.Width - 1, sender.Height - 1))
+            bs.Dispose()
 
         Catch ex As Exception
         End Try
