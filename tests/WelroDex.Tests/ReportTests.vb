@@ -103,6 +103,47 @@ Public Class ReportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The reports' period list (frmRGDateRangeOrPeriodSelection, timesheets as its source) asks each
+    ''' site for its timesheet dates from the year's start with no end date: every submitted timesheet
+    ''' since then comes back, oldest first.
+    ''' </summary>
+    <Fact>
+    Public Sub TimesheetPeriodsSinceTheYearsStartAreListedWithNoEndDate()
+        WithApi(Sub(api)
+                    Dim err = "", id As Long
+                    Dim office = "Office " & Guid.NewGuid.ToString("N")
+                    Assert.True(api.CreateLocationOptions("harbourcafe", office, id, err), err)
+                    Dim data = IO.Directory.GetDirectories(IO.Path.GetTempPath, "api-*").Single(Function(d) IO.Directory.GetFiles(d, "*.json", IO.SearchOption.AllDirectories).Any(Function(f) IO.File.ReadAllText(f).Contains(office)))
+                    ' The cafe's timesheet list as the API holds it: the weeks of 3, 10 and 24 March 2025 submitted, 17 March not.
+                    Dim list As New ObsaTo.Core.TimesheetList
+                    Dim items = CType(GetType(ObsaTo.Core.TimesheetList).GetField("mItems", All).GetValue(list), IList)
+                    For Each day In {24, 3, 17, 10}
+                        Dim sheet As New ObsaTo.Core.TimesheetDetail With {.IsSubmitted = day <> 17}
+                        GetType(ObsaTo.Core.TimesheetDetail).GetField("mtStartDate", All).SetValue(sheet, New Date(2025, 3, day))
+                        GetType(ObsaTo.Core.TimesheetDetail).GetField("mtEndDate", All).SetValue(sheet, New Date(2025, 3, day + 6))
+                        items.Add(sheet)
+                    Next
+                    IO.Directory.CreateDirectory(IO.Path.Combine(data, "harbourcafe", "Timesheets"))
+                    IO.File.WriteAllText(IO.Path.Combine(data, "harbourcafe", "Timesheets", "_.json"), ObsaTo.Core.JSONSerialise(list))
+
+                    _comodMain.BridaToAPIv2_0 = api
+                    Cloud.Session.modSession.Username = "harbourcafe"
+                    _comodFiles.Access = New clAccess
+                    _comodFiles.AppCredentials = Nothing
+                    Dim gd As New clGarviDexSettings
+                    gd.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = "harbourcafe", .FullSiteName = "Harbour Cafe"})
+                    _comodFiles.GarviDex = gd
+                    Try
+                        Dim site As New clsSiteFiles("harbourcafe", gd, _comodFiles.Access)
+                        Dim expected = {3, 10, 24}.Select(Function(day) New Date(2025, 3, day).ToString("ddd d MMM yyyy")).ToList
+                        Assert.Equal(expected, site.Site_TimeSheetDates(New Date(2025, 1, 1), New Date(1900, 1, 1)))
+                    Finally
+                        _comodMain.BridaToAPIv2_0 = Nothing
+                    End Try
+                End Sub)
+    End Sub
+
     ''' <summary>A report as the frmRG* forms write one: its steps, and its data with the grid actions.</summary>
     Private Class HoursReport
         Inherits frmRGBaseReport
