@@ -102,7 +102,7 @@ Partial Public Module modSportal
         myCall = myCall & "&de_addressees=" & modSportalAPI_44.URLEncode(EmailTo)
         myCall = myCall & "&de_sender=" & modSportalAPI_44.URLEncode(EmailFrom)
         myCall = myCall & "&de_subject=" & modSportalAPI_44.URLEncode(EmailSubject)
-        myCall = myCall & "&de_body=" & EmailBody
+        myCall = myCall & "&de_body=" & modSportalAPI_44.URLEncode(EmailBody)
 
         ' A ten-digit stamp in the form day, month, two-digit year, hour, minute. It changes once
         ' a minute.
