@@ -143,7 +143,7 @@ Friend Module RequestHelper
 
 #Region "Central Enterprise"
 
-    Public Function ExecuteRestCommand(ByVal command As SportalRestAPI.restCommand, Optional ByVal server As String = "", Optional ByVal errorText As String = "", Optional ByVal timeoutSeconds As Integer = 120) As Object
+    Public Function ExecuteRestCommand(ByVal command As SportalRestAPI.restCommand, Optional ByVal server As String = "", Optional ByRef errorText As String = "", Optional ByVal timeoutSeconds As Integer = 120) As Object
         Dim result As Boolean = True
         Dim myutil As New Utils
 

@@ -163,9 +163,14 @@ Namespace WelroDex
         Dim json As String = JSONUtils.JSON_Serialise(xSql)
         Dim b64 As String = Util.StringToFromB64(json, "TheClinicSqlAccessREST")
 
-        ' No error text is read back here, so unlike GetDataSetFromAPI this method raises none
-        ' itself; anything other than a DataSet becomes Nothing.
-        Dim x = RemoteRequests.RequestHelper.ExecuteRestCommand(New SportalRestAPI.restCommand(SportalRestAPI.restCMDType.ExternalSqlServerAccess, b64), "", "", 120)
+        ' A failed request comes back as False and is raised here, with its error text, so
+        ' DoUpdate and DoUpdateByID do not report success; anything else that is not a DataSet
+        ' becomes Nothing.
+        Dim errorMsg As String = ""
+        Dim x = RemoteRequests.RequestHelper.ExecuteRestCommand(New SportalRestAPI.restCommand(SportalRestAPI.restCMDType.ExternalSqlServerAccess, b64), "", errorMsg, 120)
+        If TypeOf x Is Boolean AndAlso Not CBool(x) Then
+            Throw New Exception(FullTableName & " | the remote update failed " & errorMsg)
+        End If
         If TypeOf x Is DataSet Then
             Return CType(x, DataSet)
         Else
@@ -404,21 +409,24 @@ Namespace WelroDex
         ' previous one.
         BlankFields()
         OpenConnection()
-        ' With no identity field, no query runs and the result stays False.
-        If idx IsNot Nothing Then
-            param.ParameterName = idx.ParamDBFieldName
-            param.Value = IDItem
-            Sql = "Select * From " & Me.FullTableName
-            WhereClause = " Where " & idx.DbFieldName & " =" & idx.ParamDBFieldName
-            paramlist.Add(param)
-            Sql = Sql & WhereClause
-            myDataTable = GetDataSet(Sql, SqlDBCon, False, paramlist).Tables(0)
-            DoReadByID = myDataTable.Rows.Count <> 0
-            If DoReadByID Then
-                LoadMeFromToDatatable(myDataTable, LoadDirection.FromTable)
+        Try
+            ' With no identity field, no query runs and the result stays False.
+            If idx IsNot Nothing Then
+                param.ParameterName = idx.ParamDBFieldName
+                param.Value = IDItem
+                Sql = "Select * From " & Me.FullTableName
+                WhereClause = " Where " & idx.SafeDbFieldName & " =" & idx.ParamDBFieldName
+                paramlist.Add(param)
+                Sql = Sql & WhereClause
+                myDataTable = GetDataSet(Sql, SqlDBCon, False, paramlist).Tables(0)
+                DoReadByID = myDataTable.Rows.Count <> 0
+                If DoReadByID Then
+                    LoadMeFromToDatatable(myDataTable, LoadDirection.FromTable)
+                End If
             End If
-        End If
-        CloseSqlConnection()
+        Finally
+            CloseSqlConnection()
+        End Try
     End Function
     Public Function DoRead(ByVal ParamArray args() As Object) As Boolean
         Dim ThisWhereClause As String = ""
@@ -439,30 +447,33 @@ Namespace WelroDex
             param.ParameterName = KeyFields.Item(fieldnocount).ParamDBFieldName
             param.Value = args(fieldnocount)
             If fieldnocount = 0 Then
-                ThisWhereClause = " Where " & KeyFields.Item(fieldnocount).DbFieldName &
+                ThisWhereClause = " Where " & KeyFields.Item(fieldnocount).SafeDbFieldName &
                     " =" & KeyFields.Item(fieldnocount).ParamDBFieldName
             Else
                 ThisWhereClause = ThisWhereClause &
-                    " AND " & KeyFields.Item(fieldnocount).DbFieldName &
+                    " AND " & KeyFields.Item(fieldnocount).SafeDbFieldName &
                     " =" & KeyFields.Item(fieldnocount).ParamDBFieldName
             End If
             paramlist.Add(param)
         Next
         Sql = Sql & ThisWhereClause
         OpenConnection()
-        mydataset = GetDataSet(Sql, SqlDBCon, False, paramlist)
-        DoRead = False
-        If mydataset IsNot Nothing Then
-            mytable = mydataset.Tables(0)
-            ' The row count converts to Boolean, so any nonzero count is True.
-            DoRead = mytable.Rows.Count
-            If DoRead = False Then
-                ' Nothing read
-            Else
-                LoadMeFromToDatatable(mytable, LoadDirection.FromTable)
+        Try
+            mydataset = GetDataSet(Sql, SqlDBCon, False, paramlist)
+            DoRead = False
+            If mydataset IsNot Nothing Then
+                mytable = mydataset.Tables(0)
+                ' The row count converts to Boolean, so any nonzero count is True.
+                DoRead = mytable.Rows.Count
+                If DoRead = False Then
+                    ' Nothing read
+                Else
+                    LoadMeFromToDatatable(mytable, LoadDirection.FromTable)
+                End If
             End If
+        Finally
             CloseSqlConnection()
-        End If
+        End Try
     End Function
 
     Public Function DoUpdateByID(ByVal How As UpdateTypes) As Boolean
@@ -494,7 +505,7 @@ Namespace WelroDex
                 Sql = "Select * From " & Me.FullTableName
                 ' This WHERE text stays in SetClause and is appended to the update or delete, so
                 ' they act on the row the check found. It is cleared for inserts.
-                SetClause = " Where " & idx.DbFieldName & " =" & idx.ParamDBFieldName
+                SetClause = " Where " & idx.SafeDbFieldName & " =" & idx.ParamDBFieldName
                 paramlist.Add(param)
                 Sql = Sql & SetClause
                 ' The existence check runs before the statement is chosen. With no row, Edit
@@ -613,9 +624,9 @@ Namespace WelroDex
                 ' computed.
                 param.Value = KeyFields.Item(ic).SqlUpdateValue
                 If ic = 0 Then
-                    SetClause = " Where " & KeyFields.Item(ic).DbFieldName & " =" & KeyFields.Item(ic).ParamDBFieldName
+                    SetClause = " Where " & KeyFields.Item(ic).SafeDbFieldName & " =" & KeyFields.Item(ic).ParamDBFieldName
                 Else
-                    SetClause = SetClause & " AND " & KeyFields.Item(ic).DbFieldName & " =" & KeyFields.Item(ic).ParamDBFieldName
+                    SetClause = SetClause & " AND " & KeyFields.Item(ic).SafeDbFieldName & " =" & KeyFields.Item(ic).ParamDBFieldName
                 End If
                 paramlist.Add(param)
             Next
