@@ -584,7 +584,7 @@ Public Class frmRGSales
                 ColProps.WordWrap = True
                 ColProps.WordWrapColWidth = MaxColWidth
 
-                If StartCounter > 0 And StartCounter Mod 6 = 0 Then
+                If (StartCounter + 1) Mod 7 = 0 Then
                     WeekColName = StringTable.StringTable.GetMessageText(246926) & xCounter.ToString & StringTable.StringTable.GetMessageText(257816)
                     xCounter = xCounter + 1
                     WeekAdded = True
