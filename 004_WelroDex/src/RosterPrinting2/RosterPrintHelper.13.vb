@@ -155,7 +155,7 @@ Partial Friend Module RosterPrintHelper
     Friend Function IsObjectEqual(a As Object, b As Object, c As Boolean) As Boolean
         ' Late-bound equality treats Nothing as the other side's default, so Nothing equals both
         ' "" and 0.
-        Return a = b
+        Return Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(a, b, c)
     End Function
     Friend Function GetFormattedCellValue(a) As Object
         Return CType(a, System.Windows.Forms.DataGridViewCell).FormattedValue
