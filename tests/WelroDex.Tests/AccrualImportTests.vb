@@ -67,4 +67,65 @@ Public Class AccrualImportTests
         End Try
     End Sub
 
+    ''' <summary>A binary workbook named with an upper-case extension (".XLSB") converts as a lower-case one does.</summary>
+    <Fact>
+    Public Sub BinaryWorkbook_WithAnUpperCaseExtension_IsConverted()
+        Dim dir As String = Path.Combine(Path.GetTempPath, "accruals-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Try
+            Dim binary As String = Path.Combine(dir, "ACCRUALS.XLSB")
+            Using wb As New XLWorkbook
+                wb.AddWorksheet("Balances").Cell(1, 1).Value = "Payroll Code"
+                wb.SaveAs(Path.Combine(dir, "made.xlsx"))
+            End Using
+            File.Move(Path.Combine(dir, "made.xlsx"), binary)
+
+            Dim converted As String = binary
+            Dim errorMsg As String = ""
+            Assert.True(clsGenericAccrImport.ConvertXLSBtoXLSX(binary, converted, errorMsg), errorMsg)
+            Assert.Equal(Path.Combine(dir, "ACCRUALS.xlsx"), converted)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>Column headings repeated further down the sheet (a report printed page by page) are hidden, so they are not read as a staff row.</summary>
+    <Fact>
+    Public Sub RepeatedColumnHeadings_AreHiddenFromTheImport()
+        Dim dir As String = Path.Combine(Path.GetTempPath, "accruals-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Try
+            Dim book As String = Path.Combine(dir, "accruals.xlsx")
+            Using wb As New XLWorkbook
+                Dim ws = wb.AddWorksheet("Balances")
+                ws.Cell(1, 1).Value = "Payroll Code"
+                ws.Cell(1, 2).Value = "Annual Leave"
+                ws.Cell(1, 3).Value = "Sick Leave"
+                ws.Cell(2, 1).Value = "E100"
+                ws.Cell(2, 2).Value = 38.5
+                ws.Cell(2, 3).Value = 7.25
+                ws.Cell(3, 1).Value = "Payroll Code"
+                ws.Cell(3, 2).Value = "Annual Leave"
+                ws.Cell(3, 3).Value = "Sick Leave"
+                ws.Cell(4, 1).Value = "E200"
+                ws.Cell(4, 2).Value = 12
+                wb.SaveAs(book)
+            End Using
+
+            Dim import As New clsGenericAccrImport(clsGenericAccrImport.eFormatType.XLFile, book, "", modEnums.enmPayrollFormat.WAGELINK, New clStaff,
+                                                   New clsGenericAccrImport.clsFileMapping("Balances", "", clsGenericAccrImport.clsFileMapping.eDataOrientation.Vertical),
+                                                   Now, "", "harbourcafe", New clGlobalSettings)
+
+            ' As TryProcessImport runs it, before the values are read.
+            Assert.True(import.PrepFile())
+            Dim rows = import.Finalgrid.Rows
+            Assert.True(rows(0).Visible)
+            Assert.True(rows(1).Visible)
+            Assert.False(rows(2).Visible)
+            Assert.True(rows(3).Visible)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class
