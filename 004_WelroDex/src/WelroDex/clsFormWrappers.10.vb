@@ -172,7 +172,10 @@ Namespace WelroDex
 
                         Next
                     Catch ex As Exception
-                        Throw ex
+                        RosterHelpers.UnlockForm(Nothing, sDatabase, True, False)
+                        _comodFiles.GarviDex = _comodMain.Clone(oTempSettings)
+                        _comodFiles.Access = _comodMain.Clone(oTempAccess)
+                        Throw
                     End Try
 
                     RosterHelpers.UnlockForm(Nothing, sDatabase, True, False)
