@@ -480,23 +480,19 @@ Namespace WelroDex
             ' Fill priority is selection, then per-cell colours, then alternate row, then rebrand
             ' background. If none applies, the cell is not filled. Only the per-cell branch
             ' changes the text colour.
+            Dim fillColor As Color? = Nothing
             If e.Item.Selected AndAlso (Me.ForcedHighlightColumn = -1 OrElse e.ColumnIndex = Me.ForcedHighlightColumn) Then
-                Using fillBrush As New SolidBrush(NewLook.Colours.modNewLookColours.SELECTED_ROW)
-                    e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
-                End Using
+                fillColor = NewLook.Colours.modNewLookColours.SELECTED_ROW
             ElseIf Me.OverrideNewLookColor Then
-                Dim cellBackColor As Color = e.Item.SubItems(e.ColumnIndex).BackColor
-                Dim cellForeColor As Color = e.Item.SubItems(e.ColumnIndex).ForeColor
-                Using fillBrush As New SolidBrush(cellBackColor)
-                    e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
-                End Using
-                textColor = cellForeColor
+                fillColor = e.Item.SubItems(e.ColumnIndex).BackColor
+                textColor = e.Item.SubItems(e.ColumnIndex).ForeColor
             ElseIf isAltRow Then
-                Using fillBrush As New SolidBrush(NewLook.Colours.modNewLookColours.ALT_ROW)
-                    e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
-                End Using
+                fillColor = NewLook.Colours.modNewLookColours.ALT_ROW
             ElseIf modRebrand.ENABLE_REBRAND Then
-                Using fillBrush As New SolidBrush(NewLook.Colours.modNewLookColours.REBRAND_BG)
+                fillColor = NewLook.Colours.modNewLookColours.REBRAND_BG
+            End If
+            If fillColor.HasValue Then
+                Using fillBrush As New SolidBrush(fillColor.Value)
                     e.Graphics.FillRectangle(fillBrush, New Rectangle(cellBounds.Left, cellBounds.Top, rightEdge - cellBounds.Left, cellBounds.Height))
                 End Using
             End If
