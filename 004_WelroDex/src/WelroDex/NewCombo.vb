@@ -46,7 +46,6 @@ Public Class NewCombo
     Friend lsAddFirstString As String = StringTable.StringTable.GetMessageText(444032)
     Friend _zeroSelectionText As String = StringTable.StringTable.GetMessageText(444066)
     Friend _defaultSelectionText As String = StringTable.StringTable.GetMessageText(444080)
-    Private popupDropDown As frmNewComboPopup = Nothing
     ''' <summary>
     ''' 0 never uses the popup form, a negative value lets AutoPopupThreshold decide, and a positive
     ''' value is an item count.
@@ -682,7 +681,7 @@ Public Class NewCombo
 
         If showPopup Then
             ' A new popup form is constructed on every open and released after it closes.
-            popupDropDown = New frmNewComboPopup(Me)
+            Dim popupDropDown As New frmNewComboPopup(Me)
 
             ' Only an OK result is applied. Checkbox mode takes the returned text through the Text
             ' setter; otherwise the returned index goes through SelectedIndex.
@@ -695,7 +694,6 @@ Public Class NewCombo
             End If
 
             popupDropDown.Dispose()
-            popupDropDown = Nothing
             Exit Sub
         End If
 
