@@ -759,9 +759,10 @@ Public Class clDB_Xero_Api
                                     For Count As Integer = 0 To Me.mvarLines.Count - 1
                                         Dim FoundLeaves2 As New List(Of String)
                                         For Count2 As Integer = 0 To Me.mvarLines(Count).Map.Count - 1
-                                            If FoundLeaves.ContainsKey(Me.mvarLines(Count).Map(Count2).EarnRate.Split(vbTab)(1)) = True Then
-                                                If FoundLeaves2.Contains(FoundLeaves(Me.mvarLines(Count).Map(Count2).EarnRate.Split(vbTab)(1))) = False Then
-                                                    FoundLeaves2.Add(FoundLeaves(Me.mvarLines(Count).Map(Count2).EarnRate.Split(vbTab)(1)))
+                                            Dim LeaveTypeID As String = Me.mvarLines(Count).Map(Count2).EarnRate.Split(vbTab)(1)
+                                            If FoundLeaves.ContainsKey(LeaveTypeID) = True Then
+                                                If FoundLeaves2.Contains(FoundLeaves(LeaveTypeID)) = False Then
+                                                    FoundLeaves2.Add(FoundLeaves(LeaveTypeID))
                                                 End If
                                             End If
                                         Next
