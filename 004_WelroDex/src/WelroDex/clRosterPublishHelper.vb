@@ -49,9 +49,6 @@ Public Class clRosterPublishHelper
 
                 Dim sc As String = rw("staffcode")
                 Dim rosterstart As Date = rw("rosterstart")
-                Dim rosterstartOnlyDate As DateTime = rw("rosterstart")
-                ' Keeps the date part only.
-                rosterstartOnlyDate = rosterstartOnlyDate.Date
                 ' Entries are keyed on the shift day's date, so each day of a roster keeps its own
                 ' entry.
                 Dim shiftOnlyDate As DateTime = rw("StartDate")
