@@ -19,7 +19,6 @@ Partial Public Class clDB_Reckon_Hosted : Implements PayrollExporter.IAppInfo
     Private _periodEndDate As Date
     Private _isWeekly As Boolean
     Private _progressCallback As PayrollExporter.delChangeProgress
-    Private _lastErrorMessage As String
     Private _currentEmployeeIndex As Integer
     Private _companyFilePath As String
 
