@@ -45,17 +45,7 @@ Namespace WelroDex
                     If _ThenByColumnIndex = -1 Then
                         Return 0
                     Else
-                        If Compare_x.Cells.Count <= _ThenByColumnIndex Then
-                            If Compare_y.Cells.Count <= _ThenByColumnIndex Then
-                                Return 0
-                            Else
-                                Return -1
-                            End If
-                        End If
-                        If Compare_y.Cells.Count <= _ThenByColumnIndex Then
-                            Return 1
-                        End If
-                        Return String.Compare(Compare_x.Cells(_ThenByColumnIndex).Body.Text, Compare_y.Cells(_ThenByColumnIndex).Body.Text)
+                        Return CompareThenByText(Compare_x, Compare_y)
                     End If
                 Else
                     Return String.Compare(Compare_x.Cells(_ByColumnIndex).Body.Text, Compare_y.Cells(_ByColumnIndex).Body.Text)
@@ -92,17 +82,7 @@ Namespace WelroDex
                         ' A secondary column in text mode is compared as text. The short-row rule
                         ' from the primary column applies to it as well.
                         If _TryConvertThenByToInt = False Then
-                            If Compare_x.Cells.Count <= _ThenByColumnIndex Then
-                                If Compare_y.Cells.Count <= _ThenByColumnIndex Then
-                                    Return 0
-                                Else
-                                    Return -1
-                                End If
-                            End If
-                            If Compare_y.Cells.Count <= _ThenByColumnIndex Then
-                                Return 1
-                            End If
-                            Return String.Compare(Compare_x.Cells(_ThenByColumnIndex).Body.Text, Compare_y.Cells(_ThenByColumnIndex).Body.Text)
+                            Return CompareThenByText(Compare_x, Compare_y)
                         End If
                     End If
 
@@ -121,6 +101,24 @@ Namespace WelroDex
                     Return -1
                 End If
             End If
+        End Function
+
+        ''' <summary>
+        ''' Compares the secondary column as text. A row with fewer cells than that column sorts
+        ''' before every row that has it, and two such short rows count as equal.
+        ''' </summary>
+        Private Function CompareThenByText(ByVal Compare_x As RowDetail, ByVal Compare_y As RowDetail) As Integer
+            If Compare_x.Cells.Count <= _ThenByColumnIndex Then
+                If Compare_y.Cells.Count <= _ThenByColumnIndex Then
+                    Return 0
+                Else
+                    Return -1
+                End If
+            End If
+            If Compare_y.Cells.Count <= _ThenByColumnIndex Then
+                Return 1
+            End If
+            Return String.Compare(Compare_x.Cells(_ThenByColumnIndex).Body.Text, Compare_y.Cells(_ThenByColumnIndex).Body.Text)
         End Function
     End Class
 
