@@ -220,11 +220,12 @@ Partial Public Class clDB_Reckon_Hosted
                         NumMins = 0
                         Numsecs = 0
                         Dim TimeParts() As String = Split(TimeString, ",")
-                        If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H") Then
+                        Dim HasHours As Boolean = mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H")
+                        If HasHours Then
                             NumHours = TimeParts(0)
                         End If
                         If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("M") Then
-                            NumMins = TimeParts(If(mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("H"), 1, 0))
+                            NumMins = TimeParts(If(HasHours, 1, 0))
                         End If
                         If mEmp.QBXMLMsgsRs.TimeTrackingQueryRs.TimeTrackingRet(y).Duration.Contains("S") Then
                             Numsecs = TimeParts(UBound(TimeParts))
