@@ -279,8 +279,9 @@ Partial Public Class clPays
 
                 PaySplits = TimesheetUtilsv2_0._Shift.modAPIShift.GetMergedSplits(TimesheetShift, SiteTimesheet.PayGroups.Columns)
 
-                If TimesheetShift.StaffCode <> "" AndAlso Days(DayNum).Rows.IndexOf(TimesheetShift.StaffCode) > -1 Then
-                    MergeDayWages(Days(DayNum).Rows(Days(DayNum).Rows.IndexOf(TimesheetShift.StaffCode)).TotalDayWage, DeptDayWages)
+                Dim EarlierRowNum As Integer = If(TimesheetShift.StaffCode = "", -1, Days(DayNum).Rows.IndexOf(TimesheetShift.StaffCode))
+                If EarlierRowNum > -1 Then
+                    MergeDayWages(Days(DayNum).Rows(EarlierRowNum).TotalDayWage, DeptDayWages)
                 End If
 
                 For SplitNum = 0 To PaySplits.Count - 1
