@@ -267,15 +267,12 @@ Public Class clGRidActions
             Return Nothing
         End Get
         Set(ByVal value As ClColumnProperties)
-            Dim Props As ClColumnProperties
+            Dim Props As ClColumnProperties = value
             If ColAction.ContainsKey(ColumnName) = True Then
-                Props = ColAction.Item(ColumnName)
+                ColAction.Item(ColumnName) = Props
             Else
-                Props = New ClColumnProperties
                 ColAction.Add(ColumnName, Props)
             End If
-            Props = value
-            ColAction.Item(ColumnName) = Props
             If Props.GroupBy = True Then
                 If GroupColumnOrder.Contains(ColumnName) = False Then
                     GroupColumnOrder.Add(ColumnName)
