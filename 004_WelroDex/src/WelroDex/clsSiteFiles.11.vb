@@ -276,8 +276,6 @@ Partial Public Class clsSiteFiles
             Else
                 SalesList.Add(New clRosterSales("", RosterStartDate, Roster, OldRoster, APIRoster, NewSubmittedForLunchHistory, Submitted, lstRolesUsed, True))
             End If
-        Catch ex As Exception
-            Throw
         Finally
             CompilerShims.RosterHelpers.UnlockForm(ParentForm, ProgressCaption, True, False)
             ' The globals are restored here whether or not the build succeeded.
