@@ -220,12 +220,7 @@ Partial Public Class cls_SiteStaffLink
 
         SqlStmt = SqlStmt & " and StaffCodeForSite = " & u.Squote(u.EscapeSql(StaffCodeForSite))
 
-        Try
-            Run_SportalSqlCmd(SqlStmt)
-        Catch ex As Exception
-            Throw
-
-        End Try
+        Run_SportalSqlCmd(SqlStmt)
 
 
     End Sub
