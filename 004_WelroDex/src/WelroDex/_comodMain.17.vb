@@ -89,7 +89,6 @@ Partial Public Module _comodMain
         If g.Items.Count = 0 Then
 
             Dim ud As BackupList = Nothing
-            Dim bSitesRestored As Boolean = False
 
             If GetBackupList(Form,
                              Username2,
@@ -127,14 +126,13 @@ Partial Public Module _comodMain
                                                                         MsgBoxStyle.OkOnly,
                                                                         Nothing)
                             Return False
-                        Else
-                            bSitesRestored = True
                         End If
                     End If
                 End If
             End If
 
-            If Not bSitesRestored Then
+            ' g still has no sites unless the restore above brought some back.
+            If g.Items.Count = 0 Then
                 Dim sMessage As String
                 If Email2 = "" Then
                     sMessage = CStr(LookupString(258062))
