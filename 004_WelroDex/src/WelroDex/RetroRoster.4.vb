@@ -53,17 +53,14 @@ Partial Public Class RetroRoster
                 Loop While NextRow <= .Rows.Count - 1
                 tempRow = NextRow
 
-                ' The walk ran past the last row, so a new row is appended.
-                If tempRow = .Rows.Count Then
-                    tempRow = .AddItem("").Index
-                    If RosterHelpers.CurrentStaff.IndexOf(Staffcode, True) >= 0 Then
-                        WhichGrid(tempRow, "Staff") = RosterHelpers.CurrentStaff(RosterHelpers.CurrentStaff.IndexOf(Staffcode, True)).FullName(True, True, True, False)
+                ' The walk ran past the last row, so a new row is appended; otherwise one is
+                ' inserted when the next row's code differs.
+                If tempRow = .Rows.Count OrElse WhichGrid(NextRow, "Code") <> Staffcode Then
+                    If tempRow = .Rows.Count Then
+                        tempRow = .AddItem("").Index
                     Else
-                        WhichGrid(tempRow, "Staff") = Staffcode
+                        tempRow = .AddItem("", tempRow).Index
                     End If
-                    WhichGrid(tempRow, "StaffCode") = Staffcode
-                ElseIf WhichGrid(NextRow, "Code") <> Staffcode Then
-                    tempRow = .AddItem("", tempRow).Index
                     If RosterHelpers.CurrentStaff.IndexOf(Staffcode, True) >= 0 Then
                         WhichGrid(tempRow, "Staff") = RosterHelpers.CurrentStaff(RosterHelpers.CurrentStaff.IndexOf(Staffcode, True)).FullName(True, True, True, False)
                     Else
