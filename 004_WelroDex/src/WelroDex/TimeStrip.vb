@@ -254,6 +254,7 @@ Public Class TimeStrip
         sizefLabelText = e.Graphics.MeasureString("XYZ", fontTimeStrip)
         ' Despite its name this holds the text height, used to centre the text vertically.
         RectWidth = sizefLabelText.Height
+        sfNoWrap = New StringFormat(StringFormatFlags.NoWrap)
 
         For i As Integer = 0 To mBlocks.Count - 2
             If mBlocks(i).Span.StartTime.Minute = 0 Then
@@ -261,7 +262,6 @@ Public Class TimeStrip
                 'Draw the TIME over the X00 Block
                 '================================
                 rectOfBlock = New RectangleF(miOverhangOverShift + mBlocks(i).Left, 0, miHourWidthPixels, Height)
-                sfNoWrap = New StringFormat(StringFormatFlags.NoWrap)
 
                 'Only colour a PH block if PH carries on past the next hour
                 bthisBlockIsPH = True
@@ -296,9 +296,9 @@ Public Class TimeStrip
                 Using brText As New SolidBrush(daporpmColor)
                     e.Graphics.DrawString(GetNewLookTimeStringAndColours(mBlocks(i).Span.StartTime), fontTimeStrip, brText, rectOfBlock, sfNoWrap)
                 End Using
-                sfNoWrap.Dispose()
             End If
         Next
+        sfNoWrap.Dispose()
         fontTimeStrip.Dispose()
     End Sub
 
