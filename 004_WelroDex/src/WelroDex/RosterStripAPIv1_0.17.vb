@@ -132,10 +132,8 @@ Namespace WelroDex
                                 If x.EndTime <= oExisting.EndTime Then
                                     x.EndTime = oExisting.StartTime
                                     AddSplit(mDayPHParts, x, "", True, False, "")
-                                ElseIf x.StartTime < oExisting.EndTime Then
-                                    x.StartTime = oExisting.EndTime
-                                    If i = ShiftRef.Splits.Count - 1 Then AddSplit(mDayPHParts, x, "", True, False, "")
                                 Else
+                                    If x.StartTime < oExisting.EndTime Then x.StartTime = oExisting.EndTime
                                     If i = ShiftRef.Splits.Count - 1 Then AddSplit(mDayPHParts, x, "", True, False, "")
                                 End If
                             ElseIf x.EndTime <= oExisting.StartTime Then
