@@ -207,16 +207,16 @@ Public Class clDB_Clock_On
                                             intBreak1 = DateDiff(DateInterval.Minute _
                                                                                , Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)) _
                                                                                , Convert.ToDateTime(.PaidSplits(intSplitCount + 1).Span.StartTime.ToString(False, False)))
-                                            blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2, intBreak1, intBreak2)
+                                            blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2)
                                         Else
                                             dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
                                             dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
-                                            blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2, intBreak1, intBreak2)
+                                            blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2)
                                         End If
                                     Else
                                         dtStartTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.StartTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
                                         dtEndTime1 = Date.ParseExact(dtModDate.Date.ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " " & Convert.ToDateTime(.PaidSplits(intSplitCount).Span.EndTime.ToString(False, False)).ToString("HH:mm", CultureInfo.InvariantCulture), "dd MMM yyyy HH:mm", CultureInfo.InvariantCulture)
-                                        blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2, intBreak1, intBreak2)
+                                        blCreate2ndShift = CheckSecondShift(dtStartTime1, dtEndTime1, dtStartTime2, dtEndTime2)
                                     End If
 
                                     ' With no mapping rules for the role, one line is written with
@@ -361,10 +361,10 @@ Public Class clDB_Clock_On
 
     ''' <summary>
     ''' Returns True only when the first shift ends on a later calendar date than it starts. Only
-    ''' then are the end time, the second shift's times and its break value rewritten. Otherwise
+    ''' then are the end time and the second shift's times rewritten. Otherwise
     ''' the ByRef values are left as passed and False is returned.
     ''' </summary>
-    Private Function CheckSecondShift(ByVal datStartTime1 As DateTime, ByRef dtEndTime1 As DateTime, ByRef dtStartTime2 As DateTime, ByRef dtEndTime2 As DateTime, ByRef intBreak1 As Integer, ByRef intBreak2 As Integer) As Boolean
+    Private Function CheckSecondShift(ByVal datStartTime1 As DateTime, ByRef dtEndTime1 As DateTime, ByRef dtStartTime2 As DateTime, ByRef dtEndTime2 As DateTime) As Boolean
         'AUTOMATICALLY CREATE A SECOND SHIFT IF THE SHIFT ENDS ON A LATER DAY THAN IT STARTED
         Dim blCreate2ndShift As Boolean = False
 
@@ -381,7 +381,6 @@ Public Class clDB_Clock_On
             dtStartTime2 = dtNextDay
             dtEndTime2 = dtAdd1
 
-            intBreak2 = 0
             blCreate2ndShift = True
         End If
         Return blCreate2ndShift
