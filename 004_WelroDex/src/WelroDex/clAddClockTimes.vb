@@ -395,7 +395,7 @@ Partial Public Class clAddClockTimes
 		Dim secondIdx% = EntryLookupModule.FindEntryIndex(secondDay, CLng(staffCode))
 		' Times are only moved between the two days when the default windows overlap.
 		If DefaultDayWindowsOverlap(ClockInDefaultStartTime, ClockOutDefaultEndTime) Then
-			stillClockedIn = CheckShiftStillOpen(stillClockedIn, firstDay, secondDay, firstIdx, secondIdx)
+			stillClockedIn = CheckShiftStillOpen(stillClockedIn, maxHours, firstDay, secondDay, firstIdx, secondIdx)
 			stillClockedIn = MoveEarlyTimeToPreviousDay(stillClockedIn, dayDate, firstDay, secondDay, firstIdx, secondIdx, CLng(staffCode), firstDayChanged, secondDayChanged)
 			If firstIdx = -1 Then firstIdx = EntryLookupModule.FindEntryIndex(firstDay, CLng(staffCode))
 			stillClockedIn = MoveClockOutToPreviousDay(stillClockedIn, firstDay, secondDay, firstIdx, secondIdx, firstDayChanged, secondDayChanged)
@@ -411,17 +411,17 @@ Partial Public Class clAddClockTimes
 	End Sub
 
 	''' <summary>
-	''' Treats the shift as closed when the next day's first time is more than MaxShiftHours after
-	''' the first day's last time. A MaxShiftHours of 0 means 14 hours.
+	''' Treats the shift as closed when the next day's first time is more than maxHours after the
+	''' first day's last time. The caller passes MaxShiftHours, with 0 meaning 14 hours.
 	''' </summary>
-	Private Function CheckShiftStillOpen(ByVal stillClockedIn As Boolean, ByVal firstDay As Core.ClockTimes.Day, ByVal secondDay As Core.ClockTimes.Day, ByVal firstIdx%, ByVal secondIdx%) As Boolean
+	Private Function CheckShiftStillOpen(ByVal stillClockedIn As Boolean, ByVal maxHours%, ByVal firstDay As Core.ClockTimes.Day, ByVal secondDay As Core.ClockTimes.Day, ByVal firstIdx%, ByVal secondIdx%) As Boolean
 		If stillClockedIn AndAlso firstIdx <> -1 AndAlso secondIdx <> -1 AndAlso
 		   firstDay.Entries(firstIdx).Times.Count > 0 AndAlso secondDay.Entries(secondIdx).Times.Count > 0 Then
 			Dim lastTime As Date = firstDay.Entries(firstIdx).Times(firstDay.Entries(firstIdx).Times.Count - 1).Time
 			Dim nextTime As Date = secondDay.Entries(secondIdx).Times(0).Time
 			If nextTime > lastTime Then
 				Dim gap As TimeSpan = nextTime - lastTime
-				If CInt(gap.TotalHours) > If(MaxShiftHours = 0, 14, MaxShiftHours) Then Return False
+				If CInt(gap.TotalHours) > maxHours Then Return False
 			End If
 		End If
 		Return stillClockedIn
