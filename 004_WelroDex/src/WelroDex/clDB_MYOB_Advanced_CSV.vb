@@ -381,24 +381,15 @@ Public Class clDB_MYOB_Advanced_CSV
 
 	Public Function Write_Timesheet(RegisteredLicensee As String, RegisteredStore As String, PayrollFormat As enmPayrollFormat, Mappings As clGlobalSettings.MyobSettings, StaffEnt As StaffListItem, payDetUse As PayDetails, Rate As Single, Multiplier As Single, FixedRate As Single, EmpRecID As String, PayrollCategory As String, timesheetDate As Date, Hours As Single, ColumnNameOrAlias As String, ColumnName As String, PayrollCodeFromBackEnd As String, Department As String, Allowance As String, Job1 As String, Job2 As String, ReallocatedFrom As String, ByRef outError As String) As Boolean Implements PayrollExporter.IAppInfo.Write_Timesheet
 		Dim Idx As Integer
-		Dim Success As Boolean
 
 		If StaffEnt.ExternalPayrollCode.Trim = "" Then
 			outError = "Unable to write data for " & FullName("", StaffEnt, True, False, False, True, False, False, False, False) & " since the External Payroll Code in the corresponding staff record is blank. Please enter the numeric EMPLOYEE ID as it appears in MYOB Advanced."
 			Return False
 		End If
 
-		Success = True
-
-		Try
-			' Integer.Parse throws on text that is not a whole number or is outside the Int32
-			' range, which is what rejects the code here. The converted value is discarded.
-			Dim EmpID As String = CStr(Integer.Parse(StaffEnt.ExternalPayrollCode))
-		Catch ex As Exception
-			Success = False
-		End Try
-
-		If Success = False Then
+		' Integer.TryParse fails on text that is not a whole number or is outside the Int32
+		' range, which is what rejects the code here. The converted value is discarded.
+		If Not Integer.TryParse(StaffEnt.ExternalPayrollCode, Nothing) Then
 			outError = "Unable to write data for " & FullName("", StaffEnt, True, False, False, True, False, False, False, False) & " since the employee record has not been setup properly. Please edit the External Payroll Code in the corresponding staff record so that it is the numeric EMPLOYEE ID as it appears in MYOB Advanced."
 			Return False
 		End If
