@@ -327,9 +327,9 @@ Public Class clDB_HR3
 
             Dim RosterPayrun As New _comodHR3.PayRuns With {.Description = "Roster_" & FullSiteName & "_" & StartDate.ToString("yyyyMMdd")}
 
-            ' The end is rebuilt from IsWeekly, so it equals the period end. The yyyy-MM-dd round
+            ' The end is the period end StartDate was counted back from. The yyyy-MM-dd round
             ' trip keeps only the date.
-            RosterPayrun.PeriodEnd = CDate(StartDate.AddDays(If(Me.IsWeekly, 6, 13)).ToString("yyyy-MM-dd"))
+            RosterPayrun.PeriodEnd = CDate(Me._PeriodEndDate.ToString("yyyy-MM-dd"))
             ' When each employee is posted on their own, every pay run holds one employee.
             RosterPayrun.NoofEmps = If(Mappings.CreateXeroEntriesIndividually, 1, Me.EmpLines.Count)
             ' The whole payload is built up in DataLines(0). The header starts it, and each record
@@ -337,7 +337,7 @@ Public Class clDB_HR3
             RosterPayrun.DataLines.Add(MainHeaderRecord)
 
             Dim DestimedTimesheet As New _comodHR3.Timesheet
-            DestimedTimesheet.weekending = CDate(StartDate.AddDays(If(Me.IsWeekly, 6, 13)).ToString("yyyy-MM-dd"))
+            DestimedTimesheet.weekending = RosterPayrun.PeriodEnd
             DestimedTimesheet.Notes = "Export"
 
             ' This heading is written only when the allocation file is created, not when appending
