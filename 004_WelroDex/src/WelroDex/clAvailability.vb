@@ -142,15 +142,10 @@ Public Class clAvailability
     End Sub
     Private Sub RemoveFromCurrentList(ByVal ThisItem As Entry)
         If _CurrentAvailabilityByStaff Is Nothing Then _CurrentAvailabilityByStaff = New SortedList(Of String, List(Of Entry))
-        ' Matches the same entry by reference, as the list removal does. Only the first match is
-        ' removed.
+        ' Matches the same entry by reference, as the list removal does (Entry does not override
+        ' Equals). Only the first match is removed.
         If _CurrentAvailabilityByStaff.ContainsKey(ThisItem.StaffCode) Then
-            For Pos As Integer = 0 To _CurrentAvailabilityByStaff(ThisItem.StaffCode).Count - 1
-                If _CurrentAvailabilityByStaff(ThisItem.StaffCode)(Pos) Is ThisItem Then
-                    _CurrentAvailabilityByStaff(ThisItem.StaffCode).RemoveAt(Pos)
-                    Exit For
-                End If
-            Next
+            _CurrentAvailabilityByStaff(ThisItem.StaffCode).Remove(ThisItem)
         End If
     End Sub
     Private Sub AddToCurrentList(ByVal ThisItem As Entry)
