@@ -381,13 +381,7 @@ Partial Public Class clDB_Ascender
                   adjPayCode = GetPayCategory(payGroup, RunningParallel, adjColumn.Name, useSubmit, staffIdx, adjColumn.NameOrAltBaseRate(), batch, currentPayGroup)
                   If adjPayCode <> "" Then
                     adjWage = AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(useSubmit.Columns(adjCol), customisedAward) * adjustment * useSubmit.Staff(staffIdx).BaseHourlyRate
-                    totalIndex = -1
-                    For t As Integer = 0 To totals.Count - 1
-                      If totals(t).PayCode = "" Then
-                        totalIndex = t
-                        Exit For
-                      End If
-                    Next
+                    totalIndex = totals.FindIndex(Function(t) t.PayCode = "")
                     If totalIndex = -1 Then
                       ' With no total under the empty key, the adjustment opens one there,
                       ' so it gets the site's company file.
