@@ -604,6 +604,21 @@ Public Class clDBEmpInfo
 
         End Function
 
+        ''' <summary>
+        ''' Selects which mapping batch to read. When both pay group batches and batch mapping are
+        ''' on, the pay batch is the key. If neither the site nor the batch setting applies, the
+        ''' key is "".
+        ''' </summary>
+        Private Shared Function MappingBatchKey(SiteGarviDex As clGarviDexSettings, ByVal Batch As String, ByVal SiteName As String, SepPayrollForMainSite As String) As String
+            If SiteGarviDex.MYOBBySite = True Then
+                If SepPayrollForMainSite <> "" Then Return SepPayrollForMainSite
+                Return SiteName
+            ElseIf SiteGarviDex.UsePayGroupBatches = True AndAlso SiteGarviDex.MYOBByBatch = True Then
+                Return Batch
+            End If
+            Return ""
+        End Function
+
         'Curently MYOB only (Ex "Consultant" from Roster shows up as "001 TR", would map to Payroll Cat "Consultant Times")
         Private Function GetMappedColumn(SiteGarviDex As clGarviDexSettings,
                                          ByVal Batch As String,
@@ -621,21 +636,7 @@ Public Class clDBEmpInfo
 
             Dim icnt As Integer
 
-            useBatch = ""
-
-            ' Selects which mapping batch to read. When both pay group batches and batch mapping
-            ' are on, the pay batch is the key. If neither the site nor the batch setting applies,
-            ' the key stays "".
-            If SiteGarviDex.MYOBBySite = True Then
-                If SepPayrollForMainSite <> "" Then
-                    useBatch = SepPayrollForMainSite
-                Else
-                    useBatch = SiteName
-                End If
-            ElseIf SiteGarviDex.UsePayGroupBatches = True AndAlso SiteGarviDex.MYOBByBatch = True Then
-                useBatch = Batch
-            Else
-            End If
+            useBatch = MappingBatchKey(SiteGarviDex, Batch, SiteName, SepPayrollForMainSite)
 
             r = ""
             icnt = Mappings.DB.Count - 1
@@ -677,20 +678,9 @@ Public Class clDBEmpInfo
             Dim i As Integer
             Dim useBatch As String
 
-            useBatch = ""
-
-            ' Batch key selection matches GetMappedColumn, so both mapping sources are keyed the
-            ' same way.
-            If SiteGarviDex.MYOBBySite = True Then
-                If SepPayrollForMainSite <> "" Then
-                    useBatch = SepPayrollForMainSite
-                Else
-                    useBatch = SiteName
-                End If
-            ElseIf SiteGarviDex.UsePayGroupBatches = True AndAlso SiteGarviDex.MYOBByBatch = True Then
-                useBatch = Batch
-            Else
-            End If
+            ' Keyed by MappingBatchKey, as in GetMappedColumn, so both mapping sources are keyed
+            ' the same way.
+            useBatch = MappingBatchKey(SiteGarviDex, Batch, SiteName, SepPayrollForMainSite)
 
             ' Batch, pay group and column must all match exactly. The first match wins, and "" is
             ' returned when none does. Unlike GetMappedColumn, the pay group is always part of the
