@@ -228,6 +228,11 @@ Public Class clAccess
         End Get
     End Property
 
+    ''' <summary>True when LoggedInUserIndex is set and points at an entry of Users.</summary>
+    Private Function HasLoggedInUser() As Boolean
+        Return LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex < Users.Count
+    End Function
+
     Public Sub ForceLoggedInUserIndex(ByVal ToIndex As Integer)
         miLoggedInUserIndex = ToIndex
         If ToIndex <> -1 Then
@@ -293,7 +298,7 @@ Public Class clAccess
 
     Public Function Allowed(ByVal Action As enumUserPerm) As Boolean
         If mbIsSystemEngineer Then Return True
-        If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex < Users.Count Then
+        If HasLoggedInUser() Then
             Return Users(LoggedInUserIndex).Allowed(Action)
         End If
         Return False
@@ -319,9 +324,7 @@ Public Class clAccess
                 Return True
             End If
 
-            If LoggedInUserIndex = -1 Then Return False
-
-            If LoggedInUserIndex < Users.Count Then
+            If HasLoggedInUser() Then
 
                 If _comodFiles.GarviDex.EnablePayroll Then
                     If Users(LoggedInUserIndex)(enumUserPerm.PAYROLL_MODULE) Then Return True
@@ -346,8 +349,7 @@ Public Class clAccess
 
     Public Function SiteIsAvailable(ByVal SiteName As String) As Boolean
         If mbIsSystemEngineer Then Return True
-        If LoggedInUserIndex = -1 Then Return False
-        If LoggedInUserIndex < Users.Count Then
+        If HasLoggedInUser() Then
             Return Users(LoggedInUserIndex).SiteIsAvailable(SiteName)
         End If
         Return False
@@ -355,8 +357,7 @@ Public Class clAccess
 
     Public Function MainSiteIsAvailable() As Boolean
         If mbIsSystemEngineer Then Return True
-        If LoggedInUserIndex = -1 Then Return False
-        If LoggedInUserIndex < Users.Count Then
+        If HasLoggedInUser() Then
 
             Return Not Users(LoggedInUserIndex).MainSiteUnavailable
         End If
@@ -398,10 +399,7 @@ Public Class clAccess
         If mbIsSystemEngineer Then
             Return True
         End If
-        If LoggedInUserIndex = -1 Then
-            Return False
-        End If
-        If LoggedInUserIndex >= Users.Count Then
+        If Not HasLoggedInUser() Then
             Return False
         End If
         Return Users(LoggedInUserIndex).IsAdmin
@@ -412,10 +410,7 @@ Public Class clAccess
             If mbIsSystemEngineer Then
                 Return ""
             End If
-            If LoggedInUserIndex = -1 Then
-                Return ""
-            End If
-            If LoggedInUserIndex >= Users.Count Then
+            If Not HasLoggedInUser() Then
                 Return ""
             End If
             Return Users(LoggedInUserIndex).EmailForgot
@@ -424,10 +419,7 @@ Public Class clAccess
             If mbIsSystemEngineer Then
                 Exit Property
             End If
-            If LoggedInUserIndex = -1 Then
-                Exit Property
-            End If
-            If LoggedInUserIndex >= Users.Count Then
+            If Not HasLoggedInUser() Then
                 Exit Property
             End If
             Users(LoggedInUserIndex).EmailForgot = value
@@ -436,14 +428,13 @@ Public Class clAccess
 
     Public Property UserName() As String
         Get
-            If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex < Users.Count Then
+            If HasLoggedInUser() Then
                 Return Users(LoggedInUserIndex).Username
             End If
             Return ""
         End Get
         Set(value As String)
-            If LoggedInUserIndex = -1 Then Exit Property
-            If LoggedInUserIndex < Users.Count Then
+            If HasLoggedInUser() Then
                 Users(LoggedInUserIndex).Username = value
             End If
         End Set
@@ -451,14 +442,13 @@ Public Class clAccess
 
     Public Property Password() As String
         Get
-            If LoggedInUserIndex <> -1 AndAlso LoggedInUserIndex < Users.Count Then
+            If HasLoggedInUser() Then
                 Return Users(LoggedInUserIndex).Password
             End If
             Return ""
         End Get
         Set(value As String)
-            If LoggedInUserIndex = -1 Then Exit Property
-            If LoggedInUserIndex < Users.Count Then
+            If HasLoggedInUser() Then
                 Users(LoggedInUserIndex).Password = value
             End If
         End Set
