@@ -124,43 +124,14 @@ Public Class frmBulkImportPayGroupSelect
         Dim PayGroupNames As New List(Of String)
         ' Collects the names present in every award into one list, without duplicates, in the order
         ' each name first appears. This list is used for the top dropdown.
-        For y As Integer = 0 To Me.AwardDetails.Count - 1
-
-            'Set GroupName
-            Dim GroupName As String = Me.AwardDetails.Keys(y)
-
-            For z As Integer = 0 To Me.AwardDetails(GroupName).Current.Groups.Count - 1
-
-                Dim PayGroupName As String = Me.AwardDetails(GroupName).Current.Groups(z).Name
-
-                If PayGroupNames.Contains(PayGroupName) = False Then
+        For Each Award As clGroups In Me.AwardDetails.Values
+            For Each Group As clGroups.clGroup In Award.Current.Groups
+                Dim PayGroupName As String = Group.Name
+                'Keep The Pay Group Only If It Exists In Every Award
+                If PayGroupNames.Contains(PayGroupName) = False AndAlso Me.AwardDetails.Values.All(Function(a) a.Current.IndexOfGroup(PayGroupName) <> -1) Then
                     PayGroupNames.Add(PayGroupName)
                 End If
-
-                'Check The Pay Group Exists In Every Award
-                Dim Found As Boolean = True
-                For v As Integer = 0 To Me.AwardDetails.Count - 1
-                    Dim InAward As Boolean = False
-                    For w As Integer = 0 To Me.AwardDetails.Values(v).Current.Groups.Count - 1
-                        If Me.AwardDetails.Values(v).Current.Groups(w).Name = PayGroupName Then
-                            InAward = True
-                            Exit For
-                        End If
-                    Next
-                    If InAward = False Then
-                        Found = False
-                        Exit For
-                    End If
-                Next
-
-                If Found = False Then
-                    If PayGroupNames.Contains(PayGroupName) = True Then
-                        PayGroupNames.Remove(PayGroupName)
-                    End If
-                End If
-
             Next
-
         Next
 
         'Add A Blank PayGroup To The List
