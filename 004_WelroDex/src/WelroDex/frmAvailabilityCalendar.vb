@@ -66,9 +66,7 @@ Public Class frmAvailabilityCalendar
         Me.LeaveStaffNames = New List(Of String)(7 * 20 - 1) {}
 
         'keep a copy of ListOfDates for recalc purposes
-        If Me.ListOfLeave IsNot ListOfDates Then
-            Me.ListOfLeave = ListOfDates
-        End If
+        Me.ListOfLeave = ListOfDates
 
         Try
             For i = 0 To Me.LeaveCellCount.Length - 1
