@@ -64,13 +64,12 @@ Partial Public Class frmOnboardingStaffManagement
         If GetEmailForgot(_comodFiles.Access) <> "" Then
             ContactEmails = GetEmailForgot(_comodFiles.Access)
         End If
-        Dim Listed As New List(Of String) From {ContactEmails.ToUpper().Trim(), ""}
+        Dim Listed As New HashSet(Of String) From {ContactEmails.ToUpper().Trim(), ""}
         For i As Integer = 0 To _onBoardingConfig.Site_Contacts.Count - 1
             ContactEmail = GetContactEmail(_onBoardingConfig.Site_Contacts(i))
             ' Skips a blank contact or one whose address is already in the list, ignoring case
             ' and surrounding spaces.
-            If Not Listed.Contains(ContactEmail.ToUpper().Trim()) Then
-                Listed.Add(ContactEmail.ToUpper().Trim())
+            If Listed.Add(ContactEmail.ToUpper().Trim()) Then
                 If ContactEmails = "" Then
                     ContactEmails = ContactEmail
                 Else
