@@ -140,8 +140,9 @@ Namespace WelroDex
                             _comodSerialise.CentralisedReadPayGroups(_comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch)
                             payGroupsByBatch.Add(_comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch, _comodFiles.Groups)
                         End If
-                        If Not sitePayGroupBatches.ContainsKey(If(_comodFiles.GarviDex.Sites(siteLoopIndex).SiteName = CStr(LookupByIndex(25274)), Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName)) Then
-                            sitePayGroupBatches.Add(If(_comodFiles.GarviDex.Sites(siteLoopIndex).SiteName = CStr(LookupByIndex(25274)), Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName), _comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch)
+                        Dim batchSiteKey As String = If(_comodFiles.GarviDex.Sites(siteLoopIndex).SiteName = CStr(LookupByIndex(25274)), Cloud.Session.modSession.Username, _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName)
+                        If Not sitePayGroupBatches.ContainsKey(batchSiteKey) Then
+                            sitePayGroupBatches.Add(batchSiteKey, _comodFiles.GarviDex.Sites(payrollSiteIndex).PayGroupBatch)
                         End If
                     End If
                     If _comodFiles.GarviDex.Sites(siteLoopIndex).SiteName <> CStr(LookupByIndex(25274)) Then
@@ -194,8 +195,9 @@ Namespace WelroDex
                         siteIndex = FindSiteIndex(_comodFiles.GarviDex.Sites, siteName)
                         If siteIndex <> -1 Then
                             mainSiteIndex = siteIndex
-                            If _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite <> "" AndAlso FindSiteIndex(_comodFiles.GarviDex.Sites, _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite) <> -1 Then
-                                mainSiteIndex = FindSiteIndex(_comodFiles.GarviDex.Sites, _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite)
+                            If _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite <> "" Then
+                                Dim separateSiteIndex As Integer = FindSiteIndex(_comodFiles.GarviDex.Sites, _comodFiles.GarviDex.Sites(siteIndex).SeparatePayrollForMainSite)
+                                If separateSiteIndex <> -1 Then mainSiteIndex = separateSiteIndex
                             End If
                             payGroupBatch = _comodFiles.GarviDex.Sites(mainSiteIndex).PayGroupBatch
                             ' The batch must be read before GetGroupForDate, because both work on
