@@ -28,8 +28,9 @@ Public Class frmEmailRosters_API
 
     Private Sub btnSendRoster_Click(sender As System.Object, e As System.EventArgs) Handles btnSendRoster.Click
         If SaveEmailAddresses() Then
-            Dim Form As New frmEmailRoster()
-            Form.ShowDialog(Me)
+            Using Form As New frmEmailRoster()
+                Form.ShowDialog(Me)
+            End Using
         End If
     End Sub
 
