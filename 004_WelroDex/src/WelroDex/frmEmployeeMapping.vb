@@ -108,11 +108,11 @@ Public Class frmEmployeeMapping
 
                             Groups.Add(Column.NameOrAliasOrAltBaseRate)
 
-                            Dim Index As Integer = _MYOB.IndexOfEmployeeMap(Column.NameOrAliasOrAltBaseRate, _Batch) ' check if there is a mapping for this column in this batch
+                            Dim Index As Integer = _MYOB.IndexOfEmployeeMap(Column.NameOrAliasOrAltBaseRate, If(_comodFiles.GarviDex.MYOBBySite, _Site, _Batch)) ' check if there is a mapping for this column in this batch or site
 
                             Dim MYOBBillNo As String = ""
 
-                            ' An index of -1 means no mapping is stored for this batch, so the
+                            ' An index of -1 means no mapping is stored for this batch or site, so the
                             ' code cell starts empty.
                             If Index <> -1 Then MYOBBillNo = _MYOB.EmployeeMappings(Index).MYOBEmployeeMap ' if there is a matching entry then get the MYOB Bill no to update the current column with
 
@@ -161,11 +161,11 @@ Public Class frmEmployeeMapping
                     For Y = .Count - 1 To 0 Step -1
 
                         ' Entries for other known batches or sites are kept. Entries for this
-                        ' batch are dropped so the rows below replace them. Entries whose batch or
+                        ' batch or site are dropped so the rows below replace them. Entries whose batch or
                         ' site is no longer in the list are discarded.
                         If l_site_batches.Contains(.Item(Y).Batch) Then
 
-                            If .Item(Y).Batch = _Batch Then .RemoveAt(Y)
+                            If .Item(Y).Batch = If(_comodFiles.GarviDex.MYOBBySite, _Site, _Batch) Then .RemoveAt(Y)
 
                         Else
 
