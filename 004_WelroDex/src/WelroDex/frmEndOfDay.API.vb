@@ -176,7 +176,7 @@ AddLotto:
                 End If
             Next j
 
-        ElseIf _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
+        ElseIf _comodFiles.SiteSettings.SiteLevelSalesByDepartment AndAlso ((_comodFiles.Depts.Use AndAlso _comodFiles.Depts.Items.Count > 0) OrElse (_comodFiles.GarviDex.SeparateSalesByDepartment AndAlso _comodFiles.GarviDex.Departments.Count > 0)) Then
 
             ' Cell k is filled from Departments(k), so the column at index k must hold the same
             ' department.
