@@ -181,9 +181,21 @@ Partial Public Class frmEndOfDay_API
                     g.DrawString(sText & sTextSecondLine, Me.Font, bClockOut, X, _rosterStrips(iStrip).Bottom, sf)
 
                 End If
+
+                sf.Dispose()
             Next
 
+            pAddedClock.Dispose()
+            pClockInLine.Dispose()
+            pClockOutLine.Dispose()
+            pManualClock.Dispose()
+            bClockIn.Dispose()
+            bClockOut.Dispose()
+            bManualClock.Dispose()
+
         Next
+
+        g.Dispose()
 
     End Sub
 
