@@ -137,7 +137,7 @@ Partial Public Class frmEndOfDay_API
             ' A non-admin holding this deny permission must accept the warning with OK; Cancel
             ' abandons the confirmation.
             If IsPermissionAllowed(_comodFiles.Access, enumUserPerm.DENY_REVIEW_CONFIRMED_END_OF_DAY) AndAlso Not _comodFiles.Access.IsAdmin() Then
-                If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & If(_finalisingAllDays, "", "") & "", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then
+                If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & If(_finalisingAllDays, "", "") & "", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then
                     RunPendingUpdate()
                     Return False
                 End If
