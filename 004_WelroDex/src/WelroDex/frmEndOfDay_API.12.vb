@@ -179,11 +179,13 @@ Partial Public Class frmEndOfDay_API
 
         If breaches.Count > 0 Then
 
-            Dim fMinEngage As New frmEndOfDayMinEngage(breaches)
+            Using fMinEngage As New frmEndOfDayMinEngage(breaches)
 
-            fMinEngage.ShowDialog(Me)
+                fMinEngage.ShowDialog(Me)
 
-            Return fMinEngage.retContinue
+                Return fMinEngage.retContinue
+
+            End Using
 
         End If
 
@@ -278,7 +280,7 @@ Partial Public Class frmEndOfDay_API
             Next
         End If
 
-        For i = 0 To mTimesheetAPIv2_0.Days(dtDay).Shifts.Count - 1
+        For i = 0 To If(mTimesheetAPIv2_0 Is Nothing, -1, mTimesheetAPIv2_0.Days(dtDay).Shifts.Count - 1)
 
             Dim x As Integer
             '----------------
@@ -345,7 +347,7 @@ Partial Public Class frmEndOfDay_API
         Next
 
         ' Timesheet staff only fill codes missing from the staff list. The staff list entry wins.
-        For iX = 0 To mTimesheetAPIv2_0.Staff.Count - 1
+        For iX = 0 To If(mTimesheetAPIv2_0 Is Nothing, -1, mTimesheetAPIv2_0.Staff.Count - 1)
             Dim sCode As String
 
             sCode = mTimesheetAPIv2_0.Staff(iX).Code
