@@ -70,7 +70,11 @@ Partial Public Class frmEndOfDay_API
         oSection.Rows.Add(oTotalRow)
         oData.Sections.Add(oSection)
         Dim oReport As New Global.DepartmentPrinting.PrintOptionsForm("Total Hours", "Total Hours", sDateRange, oData, New ObsaTo.Core.CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
-        oReport.ShowDialog(Me)
+        Try
+            oReport.ShowDialog(Me)
+        Finally
+            oReport.Dispose()
+        End Try
 
     End Sub
 
