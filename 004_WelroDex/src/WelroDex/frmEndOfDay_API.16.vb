@@ -39,9 +39,9 @@ Partial Public Class frmEndOfDay_API
         If chkCostPerShift.Checked = False AndAlso _indicateOvertime = False Then Exit Sub
 
         ldShiftCost = 0
-        ' Static locals are set up only on the first call, so this clone of _roster is taken once
-        ' and later changes to _roster do not reach GetStaffEndOfDay below.
-        Static _currentRoster As Roster = _comodMain.Clone(Of Roster)(_roster)
+        ' A fresh clone of _roster is taken on each call, so GetStaffEndOfDay below always sees
+        ' the current roster.
+        Dim _currentRoster As Roster = _comodMain.Clone(Of Roster)(_roster)
 
         If lsStaffCode <> "" Then
             ldDate = mtTimesheetStartDate.AddDays(miDayIndexBase14)
