@@ -214,9 +214,8 @@ Partial Public Class frmEndOfDay_API
         End If
 
         If _comodFiles.GarviDex.EndOfDayByDepartment = True Then
-            ' This title needs at least one department in msDepartmentFilter, because
-            ' DepartmentListText reads entry 0. Unlike the other branch, it counts the day from
-            ' the timesheet start rather than BaseDate.
+            ' An empty msDepartmentFilter gives an empty department list in this title. Unlike
+            ' the other branch, it counts the day from the timesheet start rather than BaseDate.
             Me.Text = pLangStrings.ProcessShifts & " for " & DepartmentListText() & " : " & Format(Me.mtTimesheetStartDate.AddDays(Me._currentDayIndex), ALMOST_LONG_DATE_FORMAT)
         Else
             Me.Text = pLangStrings.ProcessShifts & " for " & Format(Me.BaseDate.AddDays(Me._currentDayIndex), ALMOST_LONG_DATE_FORMAT)
@@ -252,8 +251,9 @@ Partial Public Class frmEndOfDay_API
     ''' Returns the filtered departments as a single delimited string.
     ''' </summary>
     Private Function DepartmentListText() As String
-        ' Requires at least one entry. For example, "Bar" and "Kitchen" give "Bar", then Comma_,
+        ' An empty filter gives "". For example, "Bar" and "Kitchen" give "Bar", then Comma_,
         ' then "Kitchen".
+        If Me.msDepartmentFilter.Count = 0 Then Return ""
         Dim result As String = Me.msDepartmentFilter(0)
         For index As Integer = 1 To Me.msDepartmentFilter.Count - 1
             result = result & pLangStrings.Comma_ & Me.msDepartmentFilter(index)
