@@ -204,20 +204,21 @@ Partial Public Class frmEndOfDay_API
         Dim senderComboBox = DirectCast(sender, ComboBox)
         ' Starting from the current DropDownWidth means the list never narrows, only widens.
         Dim width As Integer = senderComboBox.DropDownWidth
-        Dim g As Graphics = senderComboBox.CreateGraphics()
-        Dim font As Font = senderComboBox.Font
-        Dim vertScrollBarWidth As Integer =
-            If(senderComboBox.Items.Count > senderComboBox.MaxDropDownItems, GetVerticalScrollBarWidth(), 0)
-        For Each s As Object In DirectCast(sender, ComboBox).Items
-            Dim sText As String = senderComboBox.GetItemText(s)
-            Dim textSize As SizeF = MeasureTextSize(g, sText, font)
-            ' Adds 15 px padding. For example, text 120.4 wide gives CInt(135.4) = 135, plus a 17
-            ' px scrollbar gives 152.
-            Dim newWidth As Integer = CInt(textSize.Width + 15) + vertScrollBarWidth
-            If width < newWidth Then
-                width = newWidth
-            End If
-        Next
+        Using g As Graphics = senderComboBox.CreateGraphics()
+            Dim font As Font = senderComboBox.Font
+            Dim vertScrollBarWidth As Integer =
+                If(senderComboBox.Items.Count > senderComboBox.MaxDropDownItems, GetVerticalScrollBarWidth(), 0)
+            For Each s As Object In DirectCast(sender, ComboBox).Items
+                Dim sText As String = senderComboBox.GetItemText(s)
+                Dim textSize As SizeF = MeasureTextSize(g, sText, font)
+                ' Adds 15 px padding. For example, text 120.4 wide gives CInt(135.4) = 135, plus a 17
+                ' px scrollbar gives 152.
+                Dim newWidth As Integer = CInt(textSize.Width + 15) + vertScrollBarWidth
+                If width < newWidth Then
+                    width = newWidth
+                End If
+            Next
+        End Using
         senderComboBox.DropDownWidth = width
     End Sub
 
