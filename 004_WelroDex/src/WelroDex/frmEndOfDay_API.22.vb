@@ -139,7 +139,7 @@ Partial Public Class frmEndOfDay_API
             ' from the day, is not confirmed, or has a blank or UNALLOCATED bookmark staff code.
             For iSelectedDepartmentIndex As Integer = msDepartmentFilter.Count - 1 To 0 Step -1
 
-                sStaffCode = mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo(msDepartmentFilter(iSelectedDepartmentIndex)).Bookmark.StaffCode
+                If mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo.ContainsKey(msDepartmentFilter(iSelectedDepartmentIndex)) Then sStaffCode = mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo(msDepartmentFilter(iSelectedDepartmentIndex)).Bookmark.StaffCode
 
                 If Not mTimesheetAPIv2_0.Days(mtTimesheetStartDate.AddDays(miDayIndexBase14)).DepartmentInfo.ContainsKey(msDepartmentFilter(iSelectedDepartmentIndex)) Then
                     RetVal.Add(msDepartmentFilter(iSelectedDepartmentIndex))
