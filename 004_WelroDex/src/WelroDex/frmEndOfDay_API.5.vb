@@ -26,7 +26,7 @@ Partial Public Class frmEndOfDay_API
         End If
 
         If Not AlreadyProcessed Then Exit Sub
-        Me.Text &= " - BATCH already processed"
+        If Not Me.Text.EndsWith(" - BATCH already processed") Then Me.Text &= " - BATCH already processed"
     End Sub
     Private Function CalculateSalesPeriod(ByVal day As Integer, Optional ByVal toNext As Boolean = False) As Integer
         Dim lastday As Integer
