@@ -61,6 +61,7 @@ Partial Class frmEndOfDay_API
             ApplyPickerToShift(sc, tpSplitPicker.StaffCode, tpSplitPicker.StartTime1, tpSplitPicker.EndTime1, tpSplitPicker.NextDay1, tpSplitPicker.Department1, tpSplitPicker.Role1, tpSplitPicker.StartTime2, tpSplitPicker.EndTime2, tpSplitPicker.NextDay2, tpSplitPicker.Department2, tpSplitPicker.Role2, tpSplitPicker.StartTime3, tpSplitPicker.EndTime3, tpSplitPicker.NextDay3, tpSplitPicker.Department3, tpSplitPicker.Role3, tpSplitPicker.StartTime4, tpSplitPicker.EndTime4, tpSplitPicker.NextDay4, tpSplitPicker.Department4, tpSplitPicker.Role4, tpSplitPicker.StartTime5, tpSplitPicker.EndTime5, tpSplitPicker.NextDay5, tpSplitPicker.Department5, tpSplitPicker.Role5)
 
 Exit_Routine:
+            tpSplitPicker.Dispose()
         End If
     End Sub
 
@@ -97,6 +98,7 @@ Exit_Routine:
                                 If Not (Balances.AccrualValues(Acr) >= 0) Then
                                     lblAccruals.Text = lblAccruals.Text & Balances.AccrualNames(Acr) & CStr(GetObjectByIndex(25846)) & Format(Balances.AccrualValues(Acr), StringTable.StringTable.GetMessageText(4932))
                                 End If
+                                Exit For
                             End If
                         Next
                     End If
@@ -163,9 +165,9 @@ Exit_Routine:
             If lStartTime.Hour = lEndTime.Hour AndAlso lStartTime.Minute = lEndTime.Minute Then
                 'Do Nothing
             Else
-                ' Existing splits are replaced only when split 1 is non-empty; otherwise non-empty
-                ' later splits are appended to the splits sc already holds.
-                If lSplitIndex = 0 Then sc.Splits.Clear()
+                ' Existing splits are cleared before the first non-empty split is added, so the
+                ' non-empty splits replace the splits sc already holds.
+                If Not lChanged Then sc.Splits.Clear()
 
                 If lStartTime.ToString(CStr(GetObjectByIndex(231084))) = CStr(GetObjectByIndex(231118)) Then
                     If lStartTime.Hour >= 24 AndAlso Not lNextDay Then
