@@ -54,7 +54,7 @@ Partial Public Class frmEndOfDay_API
         lpRost = CType(sender, RosterStripAPIv2_0)
         ' Strip names follow the pattern "prefix_N", and N is the row index.
         hlpShift = CInt(lpRost.Name.Split("_"c)(1))
-        sStaffCode = CStr(lpRost.Tag)
+        sStaffCode = CStr(HeaderLabels(hlpShift).Tag)
 
         oStaffMem = New ObsaTo.Core.StaffListItem
 
@@ -260,6 +260,7 @@ Partial Public Class frmEndOfDay_API
         End If
 
         frm.ShowDialog(Me)
+        frm.Dispose()
         frm = Nothing
 
     End Sub
