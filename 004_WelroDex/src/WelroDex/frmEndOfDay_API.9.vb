@@ -90,7 +90,9 @@ Partial Public Class frmEndOfDay_API
         ' Removed here and added again below so that repopulating the same row never attaches
         ' HandlePopups twice. Rows that end up hidden are left with no handler.
         RemoveHandler HeaderLabels(r).MouseDown, AddressOf HandlePopups
+        Dim oldHeaderImage As Image = HeaderLabels(r).Image
         HeaderLabels(r).Image = Nothing
+        If oldHeaderImage IsNot Nothing Then oldHeaderImage.Dispose()
         ' Undoes the leading space added beside the note icon on an earlier pass, so spaces do not
         ' build up on each refresh.
         HeaderLabels(r).Text = Trim(HeaderLabels(r).Text)
