@@ -164,12 +164,23 @@ Partial Public Class frmEndOfDay_API_Faster
                     Else
                         g.DrawString(Time & LastEventRole, Me.Font, linebrush, X, Me._rosterStrips(i).Bottom, sf)
                     End If
+                    sf.Dispose()
 
                 Next
+
+                addedpen.Dispose()
+                inpen.Dispose()
+                linepen.Dispose()
+                manualpen.Dispose()
+                inbrush.Dispose()
+                linebrush.Dispose()
+                manualbrush.Dispose()
 
             End If
 
         Next
+
+        g.Dispose()
 
     End Sub
 
