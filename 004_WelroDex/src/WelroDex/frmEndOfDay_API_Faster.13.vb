@@ -124,9 +124,10 @@ Partial Public Class frmEndOfDay_API_Faster
         Next
 
         If CurDayList.Count > 0 Then
-            Dim f As New frmEndOfDayMinEngage(CurDayList)
-            f.ShowDialog(Me)
-            RunEndOfDayCheck = f.retContinue
+            Using f As New frmEndOfDayMinEngage(CurDayList)
+                f.ShowDialog(Me)
+                RunEndOfDayCheck = f.retContinue
+            End Using
         Else
             RunEndOfDayCheck = True
         End If
@@ -196,7 +197,7 @@ Partial Public Class frmEndOfDay_API_Faster
             Next
         End If
 
-        For iStaffInd As Integer = 0 To mTimesheetAPIv2_0.Days(dtDate).Shifts.Count - 1
+        For iStaffInd As Integer = 0 To If(mTimesheetAPIv2_0 Is Nothing, -1, mTimesheetAPIv2_0.Days(dtDate).Shifts.Count - 1)
             Dim iStaffAll_ind As Integer = Global.App.RosterHelpers.CurrentStaff.IndexOf(mTimesheetAPIv2_0.Days(dtDate).Shifts(iStaffInd).StaffCode, True)
 
             If iStaffAll_ind <> -1 AndAlso
