@@ -231,9 +231,7 @@ Partial Public Class frmEndOfDay_API_Faster
 			Next
 			' The flag left by the last loop pass is overwritten here, so the update runs only if
 			' at least one department survives.
-			If Departments.Count > 0 Then
-				UpdateFlag = True
-			End If
+			UpdateFlag = Departments.Count > 0
 		Else
 			UpdateFlag = HideHoursForDay()
 		End If
