@@ -68,6 +68,7 @@ Partial Public Class frmEndOfDay_API_Faster
         Dim sTotalRow As New clPrintData.RowDetail(30, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
         sTotalRow.Cells.AddText("Weekly Total :")
         sTotalRow.Cells.AddText(Format(sTotalHours, "######0.00"))
+        sSect.Rows.Add(sTotalRow)
 
         sSect.ApplyColumnStyle(0, enumTextAlignment.MiddleLeft, 12, FontStyle.Regular, clPrintData.enumBorders.None)
         sSect.ApplyColumnStyle(1, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.None)
