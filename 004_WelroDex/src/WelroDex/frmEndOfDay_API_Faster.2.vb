@@ -170,9 +170,7 @@ Partial Public Class frmEndOfDay_API_Faster
         _timesheet = New Timesheet(mtTimesheetStartDate, mtTimesheetEndDate)
 
         If _comodFiles.GarviDex.EndOfDayByDepartment Then
-            ' The department title counts the day offset from the timesheet start date, while the
-            ' other title counts it from BaseDate.
-            Me.Text = StringTable.GetMessageText(620364) + BuildDepartmentText() + StringTable.GetMessageText(126568) + Format(mtTimesheetStartDate.AddDays(_dayOffset), StringTable.GetMessageText(219136))
+            Me.Text = StringTable.GetMessageText(620364) + BuildDepartmentText() + StringTable.GetMessageText(126568) + Format(RosterDate, StringTable.GetMessageText(219136))
 
         Else
             Me.Text = StringTable.GetMessageText(620364) + Format(BaseDate.AddDays(_dayOffset), StringTable.GetMessageText(219136))
