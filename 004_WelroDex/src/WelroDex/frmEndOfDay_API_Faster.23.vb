@@ -292,6 +292,8 @@ Partial Public Class frmEndOfDay_API_Faster
             End If
         Next
 
+        g.Dispose()
+
         cob.DropDownWidth = intWidthCombo
 
     End Sub
