@@ -107,8 +107,7 @@ Partial Public Class frmEndOfDay_API_Faster
             Next
         End If
 
-        If _comodFiles.GarviDex.ReadClockTimesFromExternalLocation Then
-            ClockTimeUtilsv2_0.modAPIClockTimev2_0.Read(Me, _comodFiles.GarviDex.ExternalClockFileUsername, mtTimesheetStartDate, mtTimesheetEndDate, Nothing, ClockTimesAPI, False, False)
+        If _comodFiles.GarviDex.ReadClockTimesFromExternalLocation AndAlso ClockTimeUtilsv2_0.modAPIClockTimev2_0.Read(Me, _comodFiles.GarviDex.ExternalClockFileUsername, mtTimesheetStartDate, mtTimesheetEndDate, Nothing, ClockTimesAPI, False, False) Then
             Dim clkExternal As clClockTimes = ClockTimeUtilsv2_0.modAPIClockTimev2_0.ConvertToclClockTimesForPrinting(ClockTimesAPI, mtTimesheetStartDate, mtTimesheetStartDate.AddDays(6))
             _clockTimes = _comodMain.MergeClockTimes(Global.App.RosterHelpers.CurrentStaff, _clockTimes, clkExternal)
             If _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate) Then
