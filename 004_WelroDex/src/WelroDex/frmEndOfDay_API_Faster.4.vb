@@ -54,9 +54,9 @@ Partial Public Class frmEndOfDay_API_Faster
         SkipValidation = IsSecondWeekOfFortnight(FortnightlyTimesheetFromDates(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate), BaseDate, _comodFiles.SiteSettings.StartDateOfFirstTimesheet)
 
         If _comodFiles.GarviDex.EndOfDayByDepartment = True Then
-            Me.Text = "GarviDex:Roster - " & Me.BuildDepartmentText() & " " & Format(mtTimesheetStartDate.AddDays(_dayOffset), "DD-MMM-YYYY")
+            Me.Text = "GarviDex:Roster - " & Me.BuildDepartmentText() & " " & Format(Me.RosterDate, "dd-MMM-yyyy")
         Else
-            Me.Text = "GarviDex:Roster - " & Format(BaseDate.AddDays(_dayOffset), "DD-MMM-YYYY")
+            Me.Text = "GarviDex:Roster - " & Format(BaseDate.AddDays(_dayOffset), "dd-MMM-yyyy")
         End If
 
         If SkipValidation = True Then
@@ -257,6 +257,7 @@ Partial Public Class frmEndOfDay_API_Faster
                                                     "These staff will have their default hours inserted if you continue with covering days.  Do you wish to continue (We recommend cancelling if you have", _
                                                     MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) = Windows.Forms.DialogResult.Cancel Then
                                 StartupHelpers.StartupTasks.RunStartupTask()
+                                Me.UnblockCallsToRefreshMe(False, False)
                                 Me.Close()
                                 Return
                             End If
@@ -354,7 +355,7 @@ Partial Public Class frmEndOfDay_API_Faster
         miRow = CInt((PositionY - 151 - Me.TopOffset) / (Me.RowSpacing + 22 + Me.SubRowOffset) - If(AdjustForHeader, 1, 0))
 
         If miRow < 0 Then
-            miRow = 9
+            miRow = 0
         End If
 
         ' Only one row is taken off when a sales row is shown, even if both conditions hold.
