@@ -135,7 +135,7 @@ Partial Public Class frmEndOfDay_API_Faster
                 End If
             Next ic
 
-        ElseIf _comodFiles.SiteSettings.SiteLevelSalesByDepartment Then
+        ElseIf _comodFiles.SiteSettings.SiteLevelSalesByDepartment AndAlso bColumnPerDepartment Then
             ' Cell i is filled for Departments(i), while the columns were built from
             ' GetAllDepartmentNames.
             For i As Integer = 0 To _comodFiles.GarviDex.Departments.Count - 1
@@ -204,7 +204,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
             ' Only the first cell is checked, so a blank first department or cost centre counts as
             ' no sales even if other columns hold figures.
-            If Trim(grdSales.Rows(0).Cells(0).Value.ToString()) = "" Then
+            If Trim(Convert.ToString(grdSales.Rows(0).Cells(0).Value)) = "" Then
                 sInterface = POSSalesSettings.SalesInterfaceNames()(CInt(_comodFiles.GlobalSettings.POSInterfaceSettings.PosInterfaceType))
                 dtSalesDay = BaseDate.AddDays(_dayOffset)
 
