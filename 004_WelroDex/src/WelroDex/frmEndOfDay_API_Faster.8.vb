@@ -224,6 +224,7 @@ Partial Public Class frmEndOfDay_API_Faster
 
         ' The dialog is modal and owned by this form, so it centres on it.
         _Frm.ShowDialog(Me)
+        _Frm.Dispose()
         _Frm = Nothing
     End Sub
 #End Region
