@@ -17,7 +17,9 @@ Partial Public Class frmEndOfDay_API_Faster
 
         'Because we add a note icon at run-time, we need to trim the label text so
         'that if there's a note, and then there's no note the text won't have the icon's width in spaces
+        Dim oldImage As System.Drawing.Image = ClockLabels(miLine).Image
         ClockLabels(miLine).Image = Nothing
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         ' Trimming removes the seven leading spaces added for a previous note icon. Without it,
         ' the padding would stay after the note is gone.
         ClockLabels(miLine).Text = Trim(ClockLabels(miLine).Text)
