@@ -70,9 +70,10 @@ Partial Public Class frmEndOfDay_API
             lNext = 0
             If grdSales.Rows(0).Cells(iAgencyStaffIndex).Value IsNot Nothing Then
                 If grdSales.Rows(0).Cells(iAgencyStaffIndex).Value.ToString <> "" Then
-                    ' Cell text that CSng cannot convert raises an error here, so later columns,
-                    ' the lock and the notes are not saved.
-                    lNext = CSng(grdSales.Rows(0).Cells(iAgencyStaffIndex).Value)
+                    ' Cell text that CSng cannot convert counts as 0.
+                    If IsNumeric(grdSales.Rows(0).Cells(iAgencyStaffIndex).Value) Then
+                        lNext = CSng(grdSales.Rows(0).Cells(iAgencyStaffIndex).Value)
+                    End If
                 End If
             End If
 
