@@ -285,7 +285,7 @@ Namespace WelroDex
             CurrentPeriod = 0
             txtFromDate = CDate(Format(Me.dtpStartDate.Value, CStr(GetLocalizedText(17108))))
             txtToDate = CDate(Format(Me.dtpEndDate.Value, CStr(GetLocalizedText(17108))))
-            ClockFiles = New List(Of String)
+            ClockFiles = _comodSerialise.GetLocalClockFileList()
             Tempdates.Clear()
 
             For i As Integer = 0 To ClockFiles.Count - 1
