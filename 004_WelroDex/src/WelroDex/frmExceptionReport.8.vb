@@ -232,6 +232,7 @@ Partial Public Class frmExceptionReport
                     ' ShowDialog blocks until DoFiltering finishes under the progress dialog.
                     ' OnFilterChanged runs it directly with no dialog.
                     pleasewaitdlg.ShowDialog()
+                    pleasewaitdlg.Dispose()
                 End If
 
         End Select
