@@ -94,6 +94,8 @@ Public Class frmFlexGridReport
                 Else
                     ReadAccrualsForEmployee(Me, False, oStaff(iCount).Code, msSites, True, oStaff, oPayGroup, moAccrualsList.Accruals, True, False)
                 End If
+            Else
+                moAccrualsList.Accruals = New List(Of clAccruals.clAccrual)
             End If
 
             iIndex = oEntries.IndexOfEntry(oStaff(iCount).Code)
@@ -104,13 +106,6 @@ Public Class frmFlexGridReport
             sAccrualName = ""
             ' The running total starts again for each employee.
             dTotalVal = 0
-
-            ' With no fixed column, the sorts also reorder column 0. They run before this
-            ' employee's rows are added, so rows added on the last pass stay unsorted.
-            C1FlexGrid1.Cols.Fixed = 0
-            C1FlexGrid1.Sort(C1.Win.C1FlexGrid.SortFlags.UseColSort, 0)
-            C1FlexGrid1.Sort(C1.Win.C1FlexGrid.SortFlags.UseColSort, 1)
-            C1FlexGrid1.Sort(C1.Win.C1FlexGrid.SortFlags.UseColSort, 2)
 
             'move staff accruals to report
             For iAdjustCount = 0 To moAccrualsList.Accruals.Count - 1
@@ -161,6 +156,11 @@ Public Class frmFlexGridReport
 
         Next
 
+        ' With no fixed column, the sort also orders by column 0. It runs once, after every
+        ' employee's rows are added, over columns 0 to 2 together.
+        C1FlexGrid1.Cols.Fixed = 0
+        C1FlexGrid1.Sort(C1.Win.C1FlexGrid.SortFlags.UseColSort, 0, 2)
+
         C1FlexGrid1.AutoSizeCols()
 
         sPrevName = ""
@@ -208,7 +208,9 @@ Public Class frmFlexGridReport
         oPrintData.Sections.Add(oSection)
 
         ' The dialog is modal and receives the finished print data.
-        Call New DepartmentPrinting.PrintOptionsForm("", "", "", oPrintData, New ObsaTo.Core.CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False).ShowDialog()
+        Using oPrintOptions As New DepartmentPrinting.PrintOptionsForm("", "", "", oPrintData, New ObsaTo.Core.CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
+            oPrintOptions.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>
