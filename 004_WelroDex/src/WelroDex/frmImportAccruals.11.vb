@@ -124,6 +124,7 @@ Partial Public Class frmImportAccruals
                             Dim payrollStaffIndex As Integer = _staffList.IndexOfName(loEntry.FullName(False, False, False, False), False, False, payrollSiteName)
                             If payrollStaffIndex <> -1 Then
                                 staffIndex = payrollStaffIndex
+                                staff = _staffList
                                 Exit For
                             End If
                         End If
