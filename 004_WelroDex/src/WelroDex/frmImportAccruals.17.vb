@@ -114,6 +114,8 @@ Partial Public Class frmImportAccruals
                                                 bNegative = False
                                                 If GetSickHoursAvailable(oEmployee.EmployeePayrollInfo.SickHours) IsNot Nothing Then
                                                     sSickTime = CStr(GetSickHoursAvailable(oEmployee.EmployeePayrollInfo.SickHours))
+                                                    bNegative = sSickTime.Contains("-")
+                                                    sSickTime = sSickTime.Replace("-", "")
                                                     sSickTime = sSickTime.Replace(GetResourceString(166854), "")
                                                     sSickTime = sSickTime.Replace(GetResourceString(159142), StringTable.StringTable.GetMessageText(21468))
                                                     sSickTime = sSickTime.Replace(StringTable.StringTable.GetMessageText(23732), StringTable.StringTable.GetMessageText(21468))
@@ -150,6 +152,8 @@ Partial Public Class frmImportAccruals
                                                 bNegative = False
                                                 If GetVacationHoursAvailable(GetVacationHours(oEmployee.EmployeePayrollInfo)) IsNot Nothing Then
                                                     sVacationTime = CStr(GetVacationHoursAvailable(GetVacationHours(oEmployee.EmployeePayrollInfo)))
+                                                    bNegative = sVacationTime.Contains("-")
+                                                    sVacationTime = sVacationTime.Replace("-", "")
                                                     sVacationTime = sVacationTime.Replace(StringTable.StringTable.GetMessageText(166854), "")
                                                     sVacationTime = sVacationTime.Replace(StringTable.StringTable.GetMessageText(159142), GetResourceString(21468))
                                                     sVacationTime = sVacationTime.Replace(GetResourceString(23732), GetResourceString(21468))
@@ -183,8 +187,9 @@ Partial Public Class frmImportAccruals
                 End If
             Catch ex As Exception
                 ShowMessageBox(Me, ex.Message, GetResourceString(143256))
-                ' Leaving here skips the final ResetGrid, unlike the request failures above, which
-                ' reset it first.
+                ' The grid and progress are reset before leaving, like the request failures above.
+                ResetGrid()
+                ResetProgress()
                 Exit Sub
             End Try
         End If
