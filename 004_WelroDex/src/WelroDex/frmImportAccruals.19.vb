@@ -224,7 +224,7 @@ Partial Public Class frmImportAccruals
             ' name, so at least four arguments must be passed.
             If My.Application.CommandLineArgs.Count = 0 Then
                 If _garviDexSettings.CentralisedPayrollBureau AndAlso _garviDexSettings.ThisLocationIsPayrollBureau Then
-                    strSiteName = _garviDexSettings.Sites(iSiteIndex).SiteName
+                    If iSiteIndex <> -1 Then strSiteName = _garviDexSettings.Sites(iSiteIndex).SiteName
                 Else
                     strSiteName = Cloud.Session.modSession.Username
                 End If
