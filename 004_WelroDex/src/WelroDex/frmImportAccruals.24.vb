@@ -76,9 +76,8 @@ Partial Public Class frmImportAccruals
 
             Public Sub AddAccrual(Hours As Double)
 
-                ' Replaces the stored hours rather than summing them, so after two calls only the
-                ' last value remains.
-                AccrualHours = Hours
+                ' Adds to the stored hours, so after two calls both values are summed.
+                AccrualHours += Hours
 
             End Sub
 
