@@ -53,6 +53,7 @@ Partial Public Class frmImportAccruals
             BuildSiteList()
             BuildSiteImports()
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
