@@ -70,7 +70,7 @@ Partial Public Class frmImportAccruals
                 ofdFileToImport.Filter = sFilter
             ElseIf sProfile = "" Then
                 ' Without a mapping profile, the filter is built from the selected item's text.
-                ofdFileToImport.Filter = CStr(cboDataFormat.SelectedItem & GetResourceString(333564) & cboDataFormat.SelectedItem.ToString().ToLower())
+                ofdFileToImport.Filter = CStr(cboDataFormat.GetItemText(cboDataFormat.SelectedItem) & GetResourceString(333564) & cboDataFormat.GetItemText(cboDataFormat.SelectedItem).ToLower())
             Else
                 ofdFileToImport.Filter = sProfile & GetResourceString(333542)
             End If
