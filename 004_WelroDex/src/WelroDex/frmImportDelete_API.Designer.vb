@@ -81,12 +81,12 @@ Partial Class frmImportDelete_API
         '
         'ColumnHeader4
         '
-        Me.ColumnHeader4.Text = "First Name"
+        Me.ColumnHeader4.Text = "Surname"
         Me.ColumnHeader4.Width = 101
         '
         'ColumnHeader2
         '
-        Me.ColumnHeader2.Text = "Surname"
+        Me.ColumnHeader2.Text = "First Name"
         Me.ColumnHeader2.Width = 99
         '
         'ColumnHeader5
