@@ -109,10 +109,10 @@ Public Class frmImportDelete_API
             Dim mDelInfo As delInfo = CType(lvwRow.Tag, delInfo)
             Dim Idx As Integer = modAPIStaffv2_0.IndexOf(StaffListIS, mDelInfo.StaffCode, False)
             ' A row is used only when its staff code is in this site's staff list, it is ticked,
-            ' and its site name matches the site being processed.
+            ' and its site name matches the site being processed (or it is at multiple sites).
             If Idx <> -1 AndAlso Idx < StaffListIS.Items.Count Then
                 If lvwRow.Checked Then
-                    If GarviDex.Sites.Item(mDelInfo.SiteIndex).SiteName = SiteName Then
+                    If mDelInfo.SiteIndex = -1 OrElse GarviDex.Sites.Item(mDelInfo.SiteIndex).SiteName = SiteName Then
                         ' Row layout used by PerformDeletes: 0 site text, 1 external code, 2
                         ' surname, 3 first name (the subitem order set in New), 4 termination date
                         ' as text, 5 staff code.
