@@ -94,7 +94,7 @@ Public Class frmImportExtraDetail
             Exit Sub
         End If
 
-        For i As Integer = 1 To Me.grdRates.usrRows.Count - 1
+        For i As Integer = 0 To Me.grdRates.usrRows.Count - 1
             If Me.grdRates(1, i).Value = 0 Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Please enter a non-Zero rate for " & Me.grdRates(0, i).Value & " OR cancel the import of this transaction", _
                     MsgBoxStyle.OkOnly, Nothing)
@@ -137,7 +137,7 @@ Public Class frmImportExtraDetail
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' No is the default button, and closing leaves retCancelled True.
-        If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Do you want to cancel add of this staff/site/activity combination?", MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo + MsgBoxStyle.Question, Nothing) = DialogResult.Yes Then
+        If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Do you want to cancel add of this staff/site/activity combination?", MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo + MsgBoxStyle.Question, Nothing) = DialogResult.Yes Then
             Me.Close()
         Else
             Exit Sub
