@@ -99,7 +99,7 @@ Partial Public Class frmImportMeridianStaff_API
                 End If
 
                 If _comodFiles.GarviDex.UsePayGroupBatches AndAlso sBatch <> "" Then
-                    _comodSerialise.CentralisedReadPayGroups(_comodFiles.GarviDex.Sites(nOurSite).PayGroupBatch)
+                    _comodSerialise.CentralisedReadPayGroups(sBatch)
                 Else
                     _comodSerialise.CentralisedReadPayGroups("")
                 End If
@@ -145,7 +145,7 @@ Partial Public Class frmImportMeridianStaff_API
 
         If oDeletes.Count > 0 Then
             If sMessage <> "" Then sMessage = sMessage & LookupByIndex(125730)
-            sMessage = sMessage & CStr(oDeletes.Count - 1) & LookupByIndex(343906)
+            sMessage = sMessage & CStr(oDeletes.Count) & LookupByIndex(343906)
         End If
 
         ' When nothing was added, updated or deleted, a fixed message is shown instead of an empty
@@ -293,7 +293,7 @@ Partial Public Class frmImportMeridianStaff_API
                 ' at 21-22.
                 ReDim sCustom(17 + RateColumnNames.Count + BooleanColumnNames.Count)
 
-                nOurSite = WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(_comodFiles.StaffAPI, sMeridianPayrollCode, lvwStaff.CheckedItems(i).SubItems(2).Text, True, False, False)
+                nOurSite = WelroDex.StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(lMeridianAPIStaff, sMeridianPayrollCode, lvwStaff.CheckedItems(i).SubItems(2).Text, True, False, False)
 
                 Dim bFound As Boolean = False
 
