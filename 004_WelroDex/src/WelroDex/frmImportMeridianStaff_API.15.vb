@@ -93,10 +93,8 @@ Partial Public Class frmImportMeridianStaff_API
 
     Private Sub BuildPayGroupColumns(sender As Object, e As EventArgs)
         Dim x As Integer
-        Dim y As Integer
         Dim z As Integer
         Dim i As Integer
-        Dim p As Integer
         Dim q As Integer
         Dim lclsGroup As clGroups.clPayGroup
         Dim lclsClockInGroup As clGroups.clPayGroup
@@ -108,41 +106,34 @@ Partial Public Class frmImportMeridianStaff_API
         If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER Then
             For x = 0 To _awardGroups.Count - 1
                 lclsGroup = CType(GetGroupAt(_awardGroups.Values(x), Now), clGroups.clPayGroup)
-                ' This loop does not use y, so each group's columns are visited once per sub-group
-                ' and the name list makes repeats do nothing. A group with no sub-groups adds no
-                ' columns.
-                For y = 0 To lclsGroup.Groups.Count - 1
-                    For z = 0 To lclsGroup.Columns.Count - 1
-                        lclsCol = lclsGroup.Columns(z)
-                        If lclsCol.IsOpt Then
-                            ' A column shared by several award groups is added only once, keyed by
-                            ' its name or alias.
-                            If Not BooleanColumnNames.Contains(CStr(lclsCol.NameOrAlias())) Then
-                                BooleanColumnNames.Add(CStr(lclsCol.NameOrAlias()))
-                                lvwStaff.Columns.Add(CStr(lclsCol.NameOrAlias()))
-                            End If
+                For z = 0 To lclsGroup.Columns.Count - 1
+                    lclsCol = lclsGroup.Columns(z)
+                    If lclsCol.IsOpt Then
+                        ' A column shared by several award groups is added only once, keyed by
+                        ' its name or alias.
+                        If Not BooleanColumnNames.Contains(CStr(lclsCol.NameOrAlias())) Then
+                            BooleanColumnNames.Add(CStr(lclsCol.NameOrAlias()))
+                            lvwStaff.Columns.Add(CStr(lclsCol.NameOrAlias()))
                         End If
-                        lclsCol = Nothing
-                    Next z
-                Next y
+                    End If
+                    lclsCol = Nothing
+                Next z
             Next x
 
             ' Rate columns are added in a second pass, so they always come after all option
             ' columns.
             For i = 0 To _awardGroups.Count - 1
                 lclsClockInGroup = CType(GetGroupAt(_awardGroups.Values(i), Now), clGroups.clPayGroup)
-                For p = 0 To lclsClockInGroup.Groups.Count - 1
-                    For q = 0 To lclsClockInGroup.Columns.Count - 1
-                        lclsClockInCol = lclsClockInGroup.Columns(q)
-                        If lclsClockInCol.UseAltRate Then
-                            If Not RateColumnNames.Contains(lclsClockInCol.NameOrAliasOrAltBaseRate()) Then
-                                RateColumnNames.Add(lclsClockInCol.NameOrAliasOrAltBaseRate())
-                                lvwStaff.Columns.Add(lclsClockInCol.NameOrAliasOrAltBaseRate())
-                            End If
+                For q = 0 To lclsClockInGroup.Columns.Count - 1
+                    lclsClockInCol = lclsClockInGroup.Columns(q)
+                    If lclsClockInCol.UseAltRate Then
+                        If Not RateColumnNames.Contains(lclsClockInCol.NameOrAliasOrAltBaseRate()) Then
+                            RateColumnNames.Add(lclsClockInCol.NameOrAliasOrAltBaseRate())
+                            lvwStaff.Columns.Add(lclsClockInCol.NameOrAliasOrAltBaseRate())
                         End If
-                        lclsClockInCol = Nothing
-                    Next q
-                Next p
+                    End If
+                    lclsClockInCol = Nothing
+                Next q
             Next i
         Else
             _selectedPayGroup = _comodFiles.Groups.GetPayGroupAt(Now)
