@@ -20,7 +20,12 @@ Partial Public Class frmImportMeridianStaff_API
         Dim FileName As String
 
         Dim Sftp As New SftpClient(SftpHost, SftpUsername, SftpPassword)
-        Sftp.Connect()
+        Try
+            Sftp.Connect()
+        Catch ex As Exception
+            Sftp.Dispose()
+            Return ""
+        End Try
         If Sftp.IsConnected Then
             DirList = Sftp.ListDirectory(SourcePath)
         Else
@@ -60,6 +65,7 @@ Partial Public Class frmImportMeridianStaff_API
         Using OutputFile As Stream = System.IO.File.OpenWrite(DestPath & StringResources2.StringTable.GetMessageText(17466) & FileName)
             Sftp.DownloadFile(SourcePath & LookupByIndex(17466) & FileName, OutputFile)
         End Using
+        Sftp.Disconnect()
 
         Dim FileCheck As String
         ' Reads the content before the rename, so the returned text is what was just downloaded.
