@@ -55,6 +55,7 @@ Public Class frmImportSelect
                 If Not fImportStaffAPI.IsDisposed Then
                     fImportStaffAPI.ShowDialog()
                 End If
+                fImportStaffAPI.Dispose()
 
             Case Else
                 ' Accruals are not imported here. The result is set and the form closes.
@@ -104,11 +105,13 @@ Public Class frmImportSelect
                     If Not fImportGroupsAPI.IsDisposed Then
                         fImportGroupsAPI.ShowDialog()
                     End If
+                    fImportGroupsAPI.Dispose()
                 Else
                     Dim fImportStaffAPI As New frmImportMeridianStaff_API(mblnRunningParallel, mcGarvidexSettings, mcMappings)
                     If Not fImportStaffAPI.IsDisposed Then
                         fImportStaffAPI.ShowDialog()
                     End If
+                    fImportStaffAPI.Dispose()
                 End If
 
             Case Else
@@ -202,11 +205,13 @@ Public Class frmImportSelect
                     If Not fBulkStaffimport_API.IsDisposed Then
                         fBulkStaffimport_API.ShowDialog(Me)
                     End If
+                    fBulkStaffimport_API.Dispose()
                 Else
                     Dim fBulkStaffImportAPI As New frmBulkImport_API(mblnRunningParallel, mcGarvidexSettings.PayrollFormat)
                     If Not fBulkStaffImportAPI.IsDisposed Then
                         fBulkStaffImportAPI.ShowDialog(Me)
                     End If
+                    fBulkStaffImportAPI.Dispose()
                 End If
 
             Case Else
