@@ -21,7 +21,7 @@ Partial Public Class frmImportStaff_API
                 ' Spaces are stripped before the prefix test so that "04 12..." still matches.
                 telephone1 = myobContact.Phone1.Value.Replace(" ", "")
                 If telephone1.StartsWith("04") OrElse telephone1.StartsWith("614") Then
-                    telephone = telephone1.Replace("0", "614")
+                    telephone = telephone1
                 End If
             End If
         End If
@@ -32,7 +32,7 @@ Partial Public Class frmImportStaff_API
                 If String.IsNullOrEmpty(myobContact.Phone2.Value) = False Then
                     telephone2 = myobContact.Phone2.Value.Replace(" ", "")
                     If telephone2.StartsWith("04") OrElse telephone2.StartsWith("614") Then
-                        telephone = telephone2.Replace("0", "614")
+                        telephone = telephone2
                     End If
                 End If
             End If
@@ -43,7 +43,7 @@ Partial Public Class frmImportStaff_API
                 If String.IsNullOrEmpty(myobContact.Phone3.Value) = False Then
                     telephone3 = myobContact.Phone3.Value.Replace(" ", "")
                     If telephone3.StartsWith("04") OrElse telephone3.StartsWith("614") Then
-                        telephone = telephone3.Replace("0", "614")
+                        telephone = telephone3
                     End If
                 End If
             End If
