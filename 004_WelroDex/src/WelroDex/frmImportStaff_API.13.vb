@@ -251,18 +251,18 @@ Partial Public Class frmImportStaff_API
                                         ' strCurrentStartDate always ends up with text or stays
                                         ' blank.
                                         Try
-                                            strCurrentStartDate = MyNewStaffMember.StartDate.Value.ToString()
+                                            strCurrentStartDate = MyNewStaffMember.StartDate.Value.ToString(StringTable.StringTable.GetMessageText(131112))
                                         Catch ex As Exception
                                             strCurrentStartDate = CStr(MyNewStaffMember.StartDate.Value)
                                         End Try
 
                                         If strStartDate IsNot Nothing OrElse strCurrentStartDate = "" Then
                                             ' And binds tighter than Or, and neither
-                                            ' short-circuits, so this reads Not((Set And equal) Or
+                                            ' short-circuits, so this reads Not((Set And differing) Or
                                             ' (Not Set And payroll date not blank)). strStartDate
                                             ' is always assigned by this point, blank when there
                                             ' is no hire date, so ToString does not see Nothing.
-                                            blnStartDateMatches = Not (MyNewStaffMember.StartDate.Set And strStartDate.ToString = strCurrentStartDate Or Not MyNewStaffMember.StartDate.Set And strStartDate.ToString <> "")
+                                            blnStartDateMatches = Not (MyNewStaffMember.StartDate.Set And strStartDate.ToString <> strCurrentStartDate Or Not MyNewStaffMember.StartDate.Set And strStartDate.ToString <> "")
                                         Else
                                             blnStartDateMatches = True
                                         End If
@@ -410,6 +410,7 @@ Partial Public Class frmImportStaff_API
 
             Catch ex As Exception
                 MessageBox.modMessageBox.Show(Me, ex.Message, StringTable.StringTable.GetMessageText(143256))
+                ApplyAccessRights()
                 Exit Sub
             End Try
 
