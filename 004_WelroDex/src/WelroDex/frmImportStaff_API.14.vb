@@ -172,12 +172,12 @@ Partial Public Class frmImportStaff_API
 
                                                 Dim StartDate As String = ""
                                                 Try
-                                                    StartDate = ExistingItem.StartDate.Value.ToString
+                                                    StartDate = CDate(ExistingItem.StartDate.Value).ToString("yyyy")
                                                 Catch ex As Exception
                                                     StartDate = CStr(ExistingItem.StartDate.Value)
                                                 End Try
 
-                                                StartDateMatch = If(CommencementDate Is Nothing AndAlso StartDate <> "", True, Not (ExistingItem.StartDate.Set And CommencementDate = StartDate Or Not ExistingItem.StartDate.Set And CommencementDate.ToString <> ""))
+                                                StartDateMatch = If(CommencementDate Is Nothing AndAlso StartDate <> "", True, (ExistingItem.StartDate.Set And CommencementDate = StartDate) Or (Not ExistingItem.StartDate.Set And CommencementDate.ToString = ""))
 
                                                 ' Name, rate, birth date and pay group must all
                                                 ' match to clear the flag.
