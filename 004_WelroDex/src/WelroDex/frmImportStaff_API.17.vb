@@ -314,7 +314,7 @@ Partial Public Class frmImportStaff_API
                         sGoodstaffBirthDate = existingStaff.DOB.Value.ToString(StringTable.StringTable.GetMessageText(131112))
                     End If
 
-                    If sGoodStaffGender = "" AndAlso existingStaff.Gender <> "" Then
+                    If existingStaff.Gender <> "" Then
                         sGoodStaffGender = existingStaff.Gender
                     End If
 
