@@ -142,23 +142,24 @@ Partial Public Class frmImportStaff_API
 
             Dim sHeaderValues As New List(Of String)
 
-            ' This assumes the record container is the document's second child node. A document
-            ' with only a root node throws here, and the Catch below reports it.
-            xmlDocNode = xmlDoc.ChildNodes(1)
+            ' The record container starts as the document's root element, whether or not an XML
+            ' declaration precedes it.
+            xmlDocNode = xmlDoc.DocumentElement
 
-            If xmlDocNode.ChildNodes(1).ChildNodes(0).Name.ToUpper = StringTable.StringTable.GetMessageText(349646) Then
-                xmlDocNode = xmlDoc.ChildNodes(1).ChildNodes(1)
+            If xmlDocNode.ChildNodes.Count > 1 AndAlso xmlDocNode.ChildNodes(1).ChildNodes(0).Name.ToUpper = StringTable.StringTable.GetMessageText(349646) Then
+                xmlDocNode = xmlDocNode.ChildNodes(1)
             End If
 
             'Collect the distinct element names of the second record as headers.
             oNode = xmlDocNode
-            ' Headers come only from the second record, with duplicate names collapsed. An element
-            ' missing from that record never becomes a column, and fewer than two records throws.
-            oHeaderEndCnt = oNode.ChildNodes(1).ChildNodes.Count - 1
+            ' Headers come only from the second record, or the only record when there is just one,
+            ' with duplicate names collapsed. An element missing from that record never becomes a column.
+            Dim headerRecord As Xml.XmlNode = oNode.ChildNodes(Math.Min(1, oNode.ChildNodes.Count - 1))
+            oHeaderEndCnt = headerRecord.ChildNodes.Count - 1
 
             For headerCnt = 0 To oHeaderEndCnt
-                If Not sHeaderValues.Contains(oNode.ChildNodes(1).ChildNodes(headerCnt).Name) Then
-                    sHeaderValues.Add(oNode.ChildNodes(1).ChildNodes(headerCnt).Name)
+                If Not sHeaderValues.Contains(headerRecord.ChildNodes(headerCnt).Name) Then
+                    sHeaderValues.Add(headerRecord.ChildNodes(headerCnt).Name)
                 End If
             Next
 
