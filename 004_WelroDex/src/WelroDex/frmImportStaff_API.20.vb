@@ -94,9 +94,11 @@ Partial Public Class frmImportStaff_API
             fp.ShowDialog(Me)
 
             If fp.retCancelled = True Then
+                fp.Dispose()
                 Exit Sub
             Else
                 PayrollCode = fp.retUserID
+                fp.Dispose()
                 '
             End If
             '
