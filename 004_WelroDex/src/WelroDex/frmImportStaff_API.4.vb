@@ -98,9 +98,10 @@ Namespace WelroDex
 
                         newStaff.FirstName = CStr(UctGridConvertedData(2, i).Value)
 
-                        ' An empty rate cell gives 0. Other text goes to Single.Parse with no
-                        ' Catch here, unlike the add branch, which falls back to 0.
-                        newStaff.BaseHourlyRate = If(Len(UctGridConvertedData(3, i).Value.ToString()) > 0, Single.Parse(CStr(UctGridConvertedData(3, i).Value)), 0)
+                        ' An empty or unreadable rate cell gives 0, as in the add branch.
+                        sngRate = 0
+                        Single.TryParse(Convert.ToString(UctGridConvertedData(3, i).Value), sngRate)
+                        newStaff.BaseHourlyRate = sngRate
 
                         sTemp = CStr(UctGridConvertedData(4, i).Value)
 
@@ -304,12 +305,14 @@ Namespace WelroDex
                         End If
 
                         ' The item joins stafflist only when ImportStaffListAltRates returns True.
-                        ' On False it is not added, yet the onboarding block below still runs for
-                        ' it and still marks and saves that record as Finalised.
+                        ' On False it is not added, and the onboarding block below is skipped so
+                        ' that record is not marked or saved as Finalised.
                         If Global.Helpers.ImportHelpers.ImportStaffListAltRates(sSite, _payGroupSource, Me, newStaff, GarvidexSettings.Sites(SiteIndex).FullSiteName) Then
                             stafflist.Items.Add(newStaff)
 
                             iAdded = iAdded + 1
+                        Else
+                            thisOnBoarded = Nothing
                         End If
                     End If
 
@@ -361,8 +364,6 @@ Namespace WelroDex
                         If GarvidexSettings.CentralisedPayrollBureau AndAlso GarvidexSettings.ThisLocationIsPayrollBureau Then
                             newStaff.IsNonPayroll = False
                         End If
-
-                        newStaff.MobileNo = CStr(GetStaffMobileNumber(nokOnBoard))
 
                         nokOnBoard = Nothing
                     End If
