@@ -148,7 +148,7 @@ Namespace WelroDex
                 ' leave the code blank and end with True.
                 If tmpInteger = -1 Then
                     ' New staff member
-                    tmpEmail = EmpDetails.Values(tmpStaffRow).PaySlipEmail.ToString
+                    tmpEmail = CStr(EmpDetails.Values(tmpStaffRow).PaySlipEmail)
                     ' Falls back to the first address's email when there is no payslip email.
                     If EmpDetails.Keys(tmpStaffRow).Addresses IsNot Nothing AndAlso EmpDetails.Keys(tmpStaffRow).Addresses.Count > 0 AndAlso (tmpEmail Is Nothing OrElse tmpEmail = "") Then
                         tmpEmail = CStr(EmpDetails.Keys(tmpStaffRow).Addresses(0).Email)
@@ -199,13 +199,13 @@ Namespace WelroDex
 
                     tmpStartDateStr = ""
                     Try
-                        tmpStartDateStr = tmpStaffItem.StartDate.Value.ToString
+                        tmpStartDateStr = tmpStaffItem.StartDate.Value.ToString("yyyy-MM-dd")
                     Catch ex As Exception
                         tmpStartDateStr = CStr(tmpStaffItem.StartDate.Value)
                     End Try
 
                     tmpSameStart = (EmpDetails.Values(tmpStaffRow).StartDate Is Nothing AndAlso tmpStartDateStr <> "") OrElse
-                        Not ((tmpStaffItem.StartDate.Set And EmpDetails.Values(tmpStaffRow).StartDate.ToString = tmpStartDateStr) Or
+                        Not ((tmpStaffItem.StartDate.Set And EmpDetails.Values(tmpStaffRow).StartDate.ToString <> tmpStartDateStr) Or
                              (Not tmpStaffItem.StartDate.Set And EmpDetails.Values(tmpStaffRow).StartDate.ToString <> ""))
 
                     ' The pay group compared here was read from this same matched record, so that
