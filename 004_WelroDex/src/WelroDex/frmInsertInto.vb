@@ -150,8 +150,8 @@ Public Class frmInsertInto
         ' Order matters: starting exactly at the shift start needs no leading part. Ending exactly
         ' at the shift end is refused. Otherwise both leftover parts must be at least
         ' MinSplitLength. With 09:00 to 17:00 and 60, a start of 09:30 fails.
-        If Me.RetStartTime = CurrentSpan.StartTime AndAlso Me.RetStartTime + Me.RetMinutes < Me.CurrentSpan.EndTime Then
-            '-- inserting at the very start, ending before the original shift ends
+        If Me.RetStartTime = CurrentSpan.StartTime AndAlso Not (Me.RetStartTime + Me.RetMinutes > Me.CurrentSpan.EndTime - Me.MinSplitLength) Then
+            '-- inserting at the very start, ending at least MinSplitLength before the original shift ends
             Return True
         ElseIf Me.RetStartTime + Me.RetMinutes = Me.CurrentSpan.EndTime Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Can not insert into to the first item in the Roster.", MsgBoxStyle.OkOnly, Nothing)
