@@ -70,8 +70,8 @@ Public Class frmInternetRosterPortal
         ' starting on the 1st covers the 1st to the 14th. If no period contains today, currentDate
         ' stays as today.
         For i As Integer = datesList.Count - 1 To 0 Step -1
-            If Now >= datesList(i) Then
-                If Now <= datesList(i).AddDays(If(GarviDex.FortnightlyRoster, 13, 6)) Then
+            If Now.Date >= datesList(i) Then
+                If Now.Date <= datesList(i).AddDays(If(GarviDex.FortnightlyRoster, 13, 6)) Then
                     currentDate = datesList(i)
                     Exit For
                 End If
@@ -127,7 +127,7 @@ Public Class frmInternetRosterPortal
 
             If chkShowWeekly.Checked Then
                 For dayIndex As Integer = 7 To 13
-                    If rosterOld.Days(weekStart.AddDays(listcount)).Published Then
+                    If rosterOld.Days(weekStart.AddDays(dayIndex)).Published Then
                         publishedList.Add(New RosterEntry(firstWeekEnd.AddDays(1), True, CStr(firstWeekEnd.AddDays(1)) & " - " & CStr(firstWeekEnd.AddDays(7))))
                         secondWeekPublished = True
                         Exit For
