@@ -55,7 +55,7 @@ Partial Public Class frmJobsByRole
 
         strSavefFile = System.Guid.NewGuid.ToString
         strSavefFile = Util.CreateHash(strSavefFile)
-        strSavefFile = Mid(strSavefFile, 1, InStr(strSavefFile, "/"))
+        strSavefFile = Replace(strSavefFile, "/", "_")
 
         strSavefFile = Util.DATATEMPFOLDER & strSavefFile & ".XML"
 
