@@ -112,7 +112,7 @@ Partial Public Class frmJobsByRole
                                             ' Wages add up over every sheet column, and stay 0
                                             ' when financials are hidden.
                                             For clmIndex = 0 To sel.Columns.Count - 1
-                                                wage += cnt.GetColumnWage(clmIndex, True, sel.Columns, award, Department)
+                                                wage += cnt.PaidSplits(pos).GetColumnWage(clmIndex, True, sel.Columns, award)
                                             Next
                                         End If
 
@@ -202,6 +202,7 @@ Partial Public Class frmJobsByRole
                                                     dr(ColumnNames(colIndex)) += rs(ColumnNames(colIndex))
                                                 Next
                                                 dr(CStr(LookupItem(515218))) += minutes / 60
+                                                dr(CStr(LookupItem(515242))) += wage
                                             End If
                                         End If
                                     Next
