@@ -43,7 +43,7 @@ Partial Public Class frmJobsByRole
         ' A row is added only when no existing row matches the code, so repeated calls do not
         ' duplicate staff.
         For Each str In mstaff
-            If dt.Select(gblCodeLine & "='" & str.Code.Replace(g_chFullStop, String.Empty) & "'").Length = 0 Then
+            If dt.Select(gblCodeLine & "='" & str.Code & "'").Length = 0 Then
                 dr = dt.NewRow
                 dr(gblCodeLine) = str.Code
                 dr(gblUsernameLine) = str.FullName(Not _comodFiles.LocOpts.ShowSurnameLast, False, False, False)
@@ -93,9 +93,9 @@ Partial Public Class frmJobsByRole
         Dim iCounter2 As Integer
         Dim iCnt As Integer
 
-        dtPeriodStart = CDate(Format(dtpStartDate.Value, "yyyyMMdd"))
+        dtPeriodStart = dtpStartDate.Value.Date
         Dim dtPeriodStarts As List(Of String) = _comodMain.GetRosterFileDates(Nothing, dtPeriodStart, False, False, True, True, Nothing, True, False, Nothing)
-        dtPeriodEnd = CDate(Format(dtpEndDate.Value, "yyyyMMdd"))
+        dtPeriodEnd = dtpEndDate.Value.Date
         ' The end is moved one day on, so the whole last day falls inside the window.
         dtPeriodEnd = DateAdd(DateInterval.Day, 1, dtPeriodEnd)
         Dim shts As New List(Of String)
@@ -120,8 +120,8 @@ Partial Public Class frmJobsByRole
         ' Stop before touching the collections if departments cannot be read.
         If Not _comodSerialise.ReadDepartments(Nothing, False, False, True) Then Exit Sub
 
-        dtPeriodStart = CDate(Format(dtpStartDate.Value, "yyyyMMdd"))
-        dtPeriodEnd = CDate(Format(dtpEndDate.Value, "yyyyMMdd"))
+        dtPeriodStart = dtpStartDate.Value.Date
+        dtPeriodEnd = dtpEndDate.Value.Date
         mStShts = New List(Of String)
         shts.Clear()
 
