@@ -112,6 +112,8 @@ Partial Public Class frmJobsByRole
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MessageBox.modMessageBox.Show(Me, ex.Message)
         End Try
 
         ' Sizing and expansion run even after an exception, because they sit outside the Try.
