@@ -178,43 +178,45 @@ Partial Public Class frmJobsByRole
 
     Private Sub OnExportClick(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        With New SaveFileDialog
-            Dim aUtils As New Utils
-            Dim aTitle As String = Me.Text & " for Period " & Format(Me.dtpStartDate.Value, "dd/MM/yyyy") & " to " & Format(Me.dtpEndDate.Value, "dd/MM/yyyy")
+        Using aDialog As New SaveFileDialog
+            With aDialog
+                Dim aUtils As New Utils
+                Dim aTitle As String = Me.Text & " for Period " & Format(Me.dtpStartDate.Value, "dd/MM/yyyy") & " to " & Format(Me.dtpEndDate.Value, "dd/MM/yyyy")
 
-            aTitle = aTitle & ".xls"
+                aTitle = aTitle & ".xls"
 
-            .Title = "Save as Excel File"
-            .FileName = aTitle
+                .Title = "Save as Excel File"
+                .FileName = aTitle
 
-            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                If .ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                Try
+                    Try
 
-                    ' Writes a sheet named "2", and the fixed cells are included so the column
-                    ' headers are exported too.
-                    Me.grdTimeSheets.SaveExcel(.FileName, CStr(2), FileFlags.IncludeFixedCells)
+                        ' Writes a sheet named "2", and the fixed cells are included so the column
+                        ' headers are exported too.
+                        Me.grdTimeSheets.SaveExcel(.FileName, CStr(2), FileFlags.IncludeFixedCells)
 
-                    ' The file is opened only if the user answers Yes.
-                    If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Would you like to view the exported data now?", MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
-                        aUtils.LaunchDoc(.FileName)
-                    End If
+                        ' The file is opened only if the user answers Yes.
+                        If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Would you like to view the exported data now?", MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
+                            aUtils.LaunchDoc(.FileName)
+                        End If
 
-                Catch ex As Exception
-                    Dim aTitleEx As String = ex.Message
+                    Catch ex As Exception
+                        Dim aTitleEx As String = ex.Message
 
-                    If Not ex.InnerException Is Nothing Then
-                        aTitleEx = aTitleEx & " - More Info - " & ex.InnerException.Message
-                    End If
+                        If Not ex.InnerException Is Nothing Then
+                            aTitleEx = aTitleEx & " - More Info - " & ex.InnerException.Message
+                        End If
 
-                    aTitleEx += vbCrLf
+                        aTitleEx += vbCrLf
 
-                    MessageBox.Show(Me, ex.Message)
-                End Try
+                        MessageBox.Show(Me, aTitleEx)
+                    End Try
 
-            End If
+                End If
 
-        End With
+            End With
+        End Using
     End Sub
 
     Private Sub OnRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs)
