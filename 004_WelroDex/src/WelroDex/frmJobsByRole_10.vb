@@ -169,7 +169,7 @@ Partial Public Class frmJobsByRole
                 .PrintParameters.PrintDocument.DefaultPageSettings.Landscape = True
 
                 'now print!
-                .PrintGrid("Grid Report", PrintGridFlags.FitToPageWidth Or PrintGridFlags.ShowPrintDialog, varHeader, tSavedForm)
+                .PrintGrid("Grid Report", PrintGridFlags.FitToPageWidth Or PrintGridFlags.ShowPreviewDialog, varHeader, tSavedForm)
 
                 ' Shows the column again that was hidden for printing, so the screen grid still
                 ' has it.
