@@ -115,23 +115,25 @@ Partial Public Class frmLeave
                     ' dated midnight three days after a start of 08:00 gives 2.67 days, which is
                     ' column 3.
                     iCol = CInt(Math.Ceiling(daysDiff.TotalDays))
-                    ' The count goes up for every leave record, but the names below are
-                    ' de-duplicated. Two records for one person on one day count 2 and list one
-                    ' name.
-                    DayLeaveCounts(iCol) += 1
+                    If iCol >= 0 Then
+                        ' The count goes up for every leave record, but the names below are
+                        ' de-duplicated. Two records for one person on one day count 2 and list one
+                        ' name.
+                        DayLeaveCounts(iCol) += 1
 
-                    'locate the index of the staff code in the array
-                    it = GetStaffIndex(App.RosterHelpers.CurrentStaff, GetStaffCode(lLeave), False)
-                    If it >= 0 Then
-                        sStaffName = App.RosterHelpers.CurrentStaff(it).FirstName & CStr(LookupObjectByIndex(4832)) & App.RosterHelpers.CurrentStaff(it).Surname
-                        lLeaveGroup = ColumnLists(iCol)
-                        If lLeaveGroup Is Nothing Then
-                            lLeaveGroup = New List(Of String)
+                        'locate the index of the staff code in the array
+                        it = GetStaffIndex(App.RosterHelpers.CurrentStaff, GetStaffCode(lLeave), False)
+                        If it >= 0 Then
+                            sStaffName = App.RosterHelpers.CurrentStaff(it).FirstName & CStr(LookupObjectByIndex(4832)) & App.RosterHelpers.CurrentStaff(it).Surname
+                            lLeaveGroup = ColumnLists(iCol)
+                            If lLeaveGroup Is Nothing Then
+                                lLeaveGroup = New List(Of String)
+                            End If
+                            If Not lLeaveGroup.Contains(sStaffName) Then
+                                lLeaveGroup.Add(sStaffName)
+                            End If
+                            ColumnLists(iCol) = lLeaveGroup
                         End If
-                        If Not lLeaveGroup.Contains(sStaffName) Then
-                            lLeaveGroup.Add(sStaffName)
-                        End If
-                        ColumnLists(iCol) = lLeaveGroup
                     End If
                 End If
             Next
@@ -196,7 +198,7 @@ Partial Public Class frmLeave
                                         iCol = CInt(Math.Ceiling(daysDiff.TotalDays))
                                         ' This drops the day before the start, which gives a
                                         ' negative column.
-                                        If iCol >= 0 And iCol < 139 Then
+                                        If iCol >= 0 And iCol <= 139 Then
                                             Try
                                                 lLeaveCodes = ColumnLists(iCol)
                                                 If lLeaveCodes Is Nothing Then
