@@ -52,7 +52,7 @@ Partial Public Class frmLeave
                     Date.Compare(_comodMain.gLeaveDates(leav).getDateOfLeave, lastDay) <= 0 And _
                     String.Compare(_comodMain.gLeaveDates(leav).getStaffCode, App.RosterHelpers.CurrentStaff(emp).Code, False) = 0
                 If OnLeave Then
-                    StaffName = StaffName & StringTable.StringTable.GetMessageText(771206)
+                    DisplayName = DisplayName & StringTable.StringTable.GetMessageText(771206)
                     Exit For
                 End If
             Next
@@ -113,6 +113,7 @@ Partial Public Class frmLeave
         ' reload.
         If frm.ShowDialog(Me) = DialogResult.OK Then BuildDayLeaveLists()
         LoadStaffLeaves()
+        frm.Dispose()
 
     End Sub
 
