@@ -62,6 +62,10 @@ Partial Public Class frmLeave
         ppv.WindowState = FormWindowState.Maximized
         ppv.Document = pd
         ppv.ShowDialog()
+        ppv.Dispose()
+        pd.Dispose()
+        bmpGrid.Dispose()
+        bmpGrid = Nothing
 
     End Sub
 
@@ -200,6 +204,7 @@ Partial Public Class frmLeave
         g.AutoSizeRows()
         f.Size = New Size(newWidth, CInt(Me.Size.Height * 0.8))
         f.ShowDialog(Me)
+        f.Dispose()
 
     End Sub
 
