@@ -77,6 +77,12 @@ Partial Public Class frmLeaveRequestEnquiry
                             grdEmails.Cols(CStr(LookupTextById(698682))).Format = CStr(LookupTextById(86598))
                         End If
                         ShowEmailPreview(a, Nothing)
+                    Else
+                        lblTo.Text = ""
+                        lblFrom.Text = ""
+                        lblSubject.Text = ""
+                        lblDateSent.Text = ""
+                        PreviewBrowser.DocumentText = ""
                     End If
                     AddHandler grdEmails.AfterRowColChange, AddressOf OnEmailRowChanged
 
@@ -86,8 +92,8 @@ Partial Public Class frmLeaveRequestEnquiry
                     If bookings.Rows.Count > 0 Then
                         grdBookings.AutoSizeCols()
                         Try
-                            grdEmails.Cols(CStr(LookupTextById(699956))).Format = CStr(LookupTextById(86598))
-                            grdEmails.Cols(CStr(LookupTextById(683032))).Format = CStr(LookupTextById(86598))
+                            grdBookings.Cols(CStr(LookupTextById(699956))).Format = CStr(LookupTextById(86598))
+                            grdBookings.Cols(CStr(LookupTextById(683032))).Format = CStr(LookupTextById(86598))
                         Catch formatError As Exception
 
                         End Try
