@@ -15,6 +15,7 @@ Partial Public Class frmLeaveRequestEnquiry
         Dim sHTML As String = ""
         ' Row 0 is the header row, so its cells give the column captions.
         Dim rHeader As Row = grdRequests.Rows(0)
+        If grdRequests.Row < grdRequests.Rows.Fixed OrElse grdRequests.Row >= grdRequests.Rows.Count Then Exit Sub
         Dim rSelected As Row = grdRequests.Rows(grdRequests.Row)
         Dim sName As String = ""
         Dim sStaffKey As String = CStr(rSelected(""))
@@ -90,6 +91,7 @@ Partial Public Class frmLeaveRequestEnquiry
 
     Private Sub CopyTextToClipboard(sender As Object, e As EventArgs)
         ' Clipboard.SetText rejects null or empty text, so this needs a loaded document.
+        If String.IsNullOrEmpty(wbXml.DocumentText) Then Exit Sub
         Windows.Forms.Clipboard.SetText(wbXml.DocumentText)
     End Sub
 
