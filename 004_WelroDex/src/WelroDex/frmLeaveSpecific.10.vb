@@ -70,7 +70,7 @@ Partial Public Class frmLeaveSpecific
             Else
                 grdLeaveInfo.SetData(iRow, StringResources2.StringTable.GetMessageText(774650), "")
             End If
-            If CDbl(grdLeaveInfo.GetData(iRow, StringResources2.StringTable.GetMessageText(774650))) < 0 Then
+            If IsNumeric(grdLeaveInfo.GetData(iRow, StringResources2.StringTable.GetMessageText(774650))) AndAlso CDbl(grdLeaveInfo.GetData(iRow, StringResources2.StringTable.GetMessageText(774650))) < 0 Then
                 grdLeaveInfo.SetCellStyle(iRow, grdLeaveInfo.Cols(StringResources2.StringTable.GetMessageText(774650)).Index, grdLeaveInfo.Styles(StringResources2.StringTable.GetMessageText(688786)))
             Else
                 grdLeaveInfo.SetCellStyle(iRow, grdLeaveInfo.Cols(StringResources2.StringTable.GetMessageText(774650)).Index, grdLeaveInfo.Styles(StringResources2.StringTable.GetMessageText(32746)))
