@@ -133,7 +133,7 @@ Partial Public Class frmLeaveSpecific
             cboStaff.SelectByKey(StaffCode, False, False)
 
         Else
-            If _comodFiles.Access.RestrictDepartments AndAlso App.RosterHelpers.CurrentStaff.IndexOf(StaffCode, True) > 0 Then
+            If _comodFiles.Access.RestrictDepartments AndAlso App.RosterHelpers.CurrentStaff.IndexOf(StaffCode, True) >= 0 Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetLookupValue(773436)), MsgBoxStyle.OkOnly, Nothing)
             Else
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetLookupValue(773706)), MsgBoxStyle.OkOnly, Nothing)
