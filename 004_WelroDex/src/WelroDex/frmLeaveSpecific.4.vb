@@ -207,7 +207,7 @@ Partial Public Class frmLeaveSpecific
         Else
             Me.vscMain.Visible = False
             Me.vscMain.Maximum = 1
-            Me.vscMain.Value = 0
+            intCurrentValue = 0
         End If
 
         ' Keeps the user's position when it still fits the new range. Otherwise it returns to the
