@@ -71,7 +71,7 @@ Partial Public Class frmLeaveSpecific
             Next gRow
             If staffName <> "" Then
                 ' Anything but OK cancels the save.
-                saveLeave = (MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(774708) & staffName & CStr(GetLookupValue(4824)), MsgBoxStyle.Question, Nothing) = DialogResult.OK)
+                saveLeave = (MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(774708) & staffName & CStr(GetLookupValue(4824)), MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, Nothing) = DialogResult.OK)
             End If
         End If
         ' With pShowMessages False no balance check is made and saving goes ahead.
@@ -161,10 +161,10 @@ Partial Public Class frmLeaveSpecific
 
         For loopDayCol = 0 To Me.LeaveRequests.Count - 1
             ' If LastPayDate2 matches no request, the loop ends with loopDayCol equal to Count, so
-            ' every strip falls to the else branch below and shows the last request's date.
+            ' the strips start from the first request, as ApplyLeaveDates does.
             If Me.LeaveRequests(loopDayCol).Date = insertDate Then Exit For
         Next
-        loopDateCol = loopDayCol
+        loopDateCol = If(loopDayCol < Me.LeaveRequests.Count, loopDayCol, 0)
         tmpNextDate = insertDate
 
         staffCode = CStr(Me.cboStaff.KeyValue(Me.cboStaff(False)))
