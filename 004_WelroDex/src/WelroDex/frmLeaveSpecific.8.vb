@@ -47,8 +47,15 @@ Partial Public Class frmLeaveSpecific
         ' Controls.Clear removes the scroll bar as well, so it is held and added back before the
         ' new rows are built.
         oScrollBar = vscMain
+        Dim oOldControls(pnlleave.Controls.Count - 1) As Control
+        pnlleave.Controls.CopyTo(oOldControls, 0)
         pnlleave.Controls.Clear()
         pnlleave.Controls.Add(oScrollBar)
+        For Each oOldControl As Control In oOldControls
+            If oOldControl IsNot oScrollBar Then
+                oOldControl.Dispose()
+            End If
+        Next
 
         ' SelectedRowIndex is used as the pixel width of the time strip and every roster strip, so
         ' the panel width less 223 leaves room for the date and hours columns. For example, a
@@ -230,7 +237,7 @@ Partial Public Class frmLeaveSpecific
             .Cols(1).Caption = CStr(GetLookupValue(774904))
             .Cols(2).Caption = StringTable.StringTable.GetMessageText(774938)
             .Cols(3).Caption = CStr(GetLookupValue(774650))
-            .Cols(4).Name = CStr(GetLookupValue(774632))
+            .Cols(4).Caption = CStr(GetLookupValue(774632))
 
             .Cols(0).Name = CStr(GetLookupValue(564648))
             .Cols(1).Name = StringTable.StringTable.GetMessageText(774904)
