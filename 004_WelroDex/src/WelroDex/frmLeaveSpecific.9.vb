@@ -144,12 +144,13 @@ Partial Public Class frmLeaveSpecific
                             End If
                             grdLeaveInfo(gridRow, GetMessageText(774904)) = Format(accrualAtEndOfDayUnits, GetMessageText(17134))
                             grdLeaveInfo.SetUserData(gridRow, GetMessageText(774632), PayGroup.Groups(groupIndex))
-                            If PayGroup.Groups(groupIndex).Accruals(payGroupAccrualIndex).Basis = modEnums.enmAccrualBasis.accrue_fixed_hours_per_non_overtime_hour_worked Then
+                            If payGroupAccrualIndex <> -1 AndAlso PayGroup.Groups(groupIndex).Accruals(payGroupAccrualIndex).Basis = modEnums.enmAccrualBasis.accrue_fixed_hours_per_non_overtime_hour_worked Then
                                 grdLeaveInfo.SetCellStyle(gridRow, grdLeaveInfo.Cols(GetMessageText(774632)).Index, grdLeaveInfo.Styles(GetMessageText(774966)))
                                 _lblwarning.Visible = True
                             End If
                         End If
                     Catch ex As Exception
+                        MessageDialogs.MessageBoxCompat.ShowMessage(Me, accrualName & ": " & ex.Message, MsgBoxStyle.OkOnly, Nothing)
                     End Try
                 End If
                 ' The name is recorded even when FindRow found no row, so the pay-group loop below
