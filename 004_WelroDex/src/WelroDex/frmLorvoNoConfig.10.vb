@@ -60,48 +60,50 @@ Partial Public Class frmLorvoNoConfig
         grdSiteMappings.Redraw = False
         grdBridaToStaff.Redraw = False
 
-        Using overlay As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
+        Try
+            Using overlay As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
 
-            With mSilkConfig.DomeCredentials
-                .CompanyId = Trim(txtDomeCompanyID.Text)
-                .UserId = Trim(txtDomeUserId.Text)
-                .Password = Trim(txtDomePassword.Text)
-            End With
+                With mSilkConfig.DomeCredentials
+                    .CompanyId = Trim(txtDomeCompanyID.Text)
+                    .UserId = Trim(txtDomeUserId.Text)
+                    .Password = Trim(txtDomePassword.Text)
+                End With
 
-            Dim emg As NewFlexGrid = grdSiteMappings
-            For uRG As Integer = emg.Rows.Fixed To emg.Rows.Count - 1
-                Dim thisrow As Row = emg.Rows(uRG)
-                ' Node rows are group headers and carry no mapping data.
-                If thisrow.IsNode Then
-                    Continue For
-                End If
-                updateSiteMapFromGrid(thisrow)
-            Next
-            emg = Nothing
+                Dim emg As NewFlexGrid = grdSiteMappings
+                For uRG As Integer = emg.Rows.Fixed To emg.Rows.Count - 1
+                    Dim thisrow As Row = emg.Rows(uRG)
+                    ' Node rows are group headers and carry no mapping data.
+                    If thisrow.IsNode Then
+                        Continue For
+                    End If
+                    updateSiteMapFromGrid(thisrow)
+                Next
+                emg = Nothing
 
-            ' Every stored site mapping gets the current company ID, including sites that have no
-            ' row in the grid.
-            For Each site As clSimpleSalonSiteMappings.clSiteMapping In mSilkConfig.SiteMappings.Items
-                site.DomeCompanyID = txtDomeCompanyID.Text
-            Next
+                ' Every stored site mapping gets the current company ID, including sites that have no
+                ' row in the grid.
+                For Each site As clSimpleSalonSiteMappings.clSiteMapping In mSilkConfig.SiteMappings.Items
+                    site.DomeCompanyID = txtDomeCompanyID.Text
+                Next
 
-            Dim efg As NewFlexGrid = grdBridaToStaff
-            For uRG As Integer = efg.Rows.Fixed To efg.Rows.Count - 1
-                Dim thisrow As Row = efg.Rows(uRG)
-                If thisrow.IsNode Then
-                    Continue For
-                End If
-                updateStaffMapFromGrid(thisrow)
-            Next
-            efg = Nothing
+                Dim efg As NewFlexGrid = grdBridaToStaff
+                For uRG As Integer = efg.Rows.Fixed To efg.Rows.Count - 1
+                    Dim thisrow As Row = efg.Rows(uRG)
+                    If thisrow.IsNode Then
+                        Continue For
+                    End If
+                    updateStaffMapFromGrid(thisrow)
+                Next
+                efg = Nothing
 
-            For Each staff As clSimpleSalonStaffMappings.clStaffMapping In mSilkConfig.StaffMappings.Items
-                staff.DomeCompanyID = txtDomeCompanyID.Text
-            Next
-        End Using
-
-        grdSiteMappings.Redraw = True
-        grdBridaToStaff.Redraw = True
+                For Each staff As clSimpleSalonStaffMappings.clStaffMapping In mSilkConfig.StaffMappings.Items
+                    staff.DomeCompanyID = txtDomeCompanyID.Text
+                Next
+            End Using
+        Finally
+            grdSiteMappings.Redraw = True
+            grdBridaToStaff.Redraw = True
+        End Try
 
     End Sub
 
