@@ -161,6 +161,7 @@ Partial Public Class frmLorvoNoConfig
         Else
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, GetResourceString(665170), MsgBoxStyle.OkOnly, Nothing)
             Me.Close()
+            Return
         End If
 
         Using waitOverlay As New AppSettings.ControlHelpers.WaitingOverlay(Me)
