@@ -147,7 +147,7 @@ Partial Public Class frmLorvoNoConfig
                                     sMatchFirstName = dictODCent(iNameIdx)(BridaToClasses.StaffDTNames.FirstName).ToString().ToUpper()
                                     ' First names are compared without case, in either direction.
                                     ' For example, "SAM" and "SAMANTHA" match each other.
-                                    If sFirstName.ToUpper().Contains(sMatchFirstName) OrElse sMatchFirstName.Contains(sFirstName.ToUpper()) Then
+                                    If sFirstName <> "" AndAlso sMatchFirstName <> "" AndAlso (sFirstName.ToUpper().Contains(sMatchFirstName) OrElse sMatchFirstName.Contains(sFirstName.ToUpper())) Then
                                         dictFullCent.Add(dictODCent(iNameIdx))
                                     End If
                                 Next
