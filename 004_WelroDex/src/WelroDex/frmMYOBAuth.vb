@@ -40,7 +40,7 @@ Public Class frmMYOBAuth
             Exit Sub
         End If
 
-        Me.retAuthCode = webMain.Url.ToString().Substring(position + 6)
+        Me.retAuthCode = webMain.Url.ToString().Substring(position + "client_code=".Length)
         ' Set before Close so the caller sees the result once the dialog returns.
         Me.retCancelled = False
 
