@@ -149,9 +149,9 @@ Partial Public Class frmManualRoster
                     row = r - 1
                 End If
 
-                ' Cells are cleared only on a row that equals r, the row where Delete was pressed.
+                ' Both rows of the shift are cleared once a marker above has set them.
                 ' Each gets empty text and the style named by resource 702514.
-                If row = r Then
+                If row <> nextrow Then
                     grdweek(row, col) = ""
                     SetGridCell(grdweek, row, col + 1, "")
                     grdweek(row, col + 2) = ""
@@ -160,7 +160,7 @@ Partial Public Class frmManualRoster
                     grdweek.SetCellStyle(row, col + 2, CType(GetCellStyleByName(grdweek.Styles, StringResources2.StringTable.GetMessageText(702514)), C1.Win.C1FlexGrid.CellStyle))
                 End If
 
-                If nextrow = r Then
+                If row <> nextrow Then
                     SetGridCell(grdweek, nextrow, col, "")
                     SetGridCell(grdweek, nextrow, col + 1, "")
                     SetGridCell(grdweek, nextrow, col + 2, "")
