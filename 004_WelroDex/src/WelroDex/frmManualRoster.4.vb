@@ -17,7 +17,7 @@ Partial Public Class frmManualRoster
     Inherits Form
 
     Private SearchText As String = ""
-    Private _weekGrids As C1.Win.C1FlexGrid.C1FlexGrid() = New C1.Win.C1FlexGrid.C1FlexGrid() {grdWeek1, grdWeek2}
+    Private _weekGrids As C1.Win.C1FlexGrid.C1FlexGrid()
 
     Private CloudRoster As clRoster = New clRoster
 
@@ -95,31 +95,31 @@ Partial Public Class frmManualRoster
                 ' source.
                 Shift.Splits.Sort(AddressOf clRoster.clRow.CompareSplit)
 
-                ' Published and department info are copied inside the shift loop, so a day with no
-                ' shifts keeps whatever the new roster starts with.
-                NewRoster.Days(d).Published = v1Roster.Days(d).Published
-
                 NewRoster.Days(d).Shifts.Add(Shift)
 
-                Dim Departments As SolriNia.Core.APIDictionaryList(Of String, SolriNia.Core.DeptInfo) = v1Roster.Days(d).DepartmentInfo
-
-                Dim DeptInfo As ObsaTo.Core.APIDictionaryList(Of String, ObsaTo.Core.Roster.DeptInfo) = NewRoster.Days(d).DepartmentInfo
-
-                For n As Integer = 0 To Departments.Count - 1
-
-                    Dim Key As Object = Departments.Keys(n)
-
-                    ' Each department key from the old roster has to exist already in the new
-                    ' day's DepartmentInfo.
-                    DeptInfo.Item(CStr(Key)).Notes = Departments.Item(CStr(Key)).Notes
-                    DeptInfo.Item(CStr(Key)).OverrideActualSales = Departments.Item(CStr(Key)).OverrideActualSales
-                    DeptInfo.Item(CStr(Key)).ProjectedSales = Departments.Item(CStr(Key)).ProjectedSales
-
-                Next n
-
-                NewRoster.Days(d).DepartmentInfo = DeptInfo
-
             Next
+
+            ' Published and department info are copied once per day, after the shift loop, so
+            ' a day with no shifts keeps them too.
+            NewRoster.Days(d).Published = v1Roster.Days(d).Published
+
+            Dim Departments As SolriNia.Core.APIDictionaryList(Of String, SolriNia.Core.DeptInfo) = v1Roster.Days(d).DepartmentInfo
+
+            Dim DeptInfo As ObsaTo.Core.APIDictionaryList(Of String, ObsaTo.Core.Roster.DeptInfo) = NewRoster.Days(d).DepartmentInfo
+
+            For n As Integer = 0 To Departments.Count - 1
+
+                Dim Key As Object = Departments.Keys(n)
+
+                ' Each department key from the old roster has to exist already in the new
+                ' day's DepartmentInfo.
+                DeptInfo.Item(CStr(Key)).Notes = Departments.Item(CStr(Key)).Notes
+                DeptInfo.Item(CStr(Key)).OverrideActualSales = Departments.Item(CStr(Key)).OverrideActualSales
+                DeptInfo.Item(CStr(Key)).ProjectedSales = Departments.Item(CStr(Key)).ProjectedSales
+
+            Next n
+
+            NewRoster.Days(d).DepartmentInfo = DeptInfo
 
         Next day
 
@@ -145,9 +145,9 @@ Partial Public Class frmManualRoster
 
         CloudRoster = RosterCloud
 
-        ' Here the end is start + 7 or + 14 days, so a weekly roster starting on the 1st gets an
-        ' end date of the 8th.
-        Roster = CloudRoster.RosterStartDate.AddDays(dblDays)
+        ' The end date is inclusive: start + 6 or + 13 days, so a weekly roster starting on the 1st
+        ' gets an end date of the 7th.
+        Roster = CloudRoster.RosterStartDate.AddDays(dblDays - 1)
 
         RosterV2 = New ObsaTo.Core.Roster(CloudRoster.RosterStartDate, Roster)
 
@@ -162,6 +162,8 @@ Partial Public Class frmManualRoster
             ' rawDays is read by position 0 to 6 or 0 to 13, so it needs at least that many days
             ' for the current period length.
             Dim rowsForThisDay As Integer = RosterCloud.rawDays(day).Rows.Count - 1
+
+            RosterV2.Days(d).Published = RosterCloud.rawDays(day).Published
 
             For row As Integer = 0 To rowsForThisDay
 
@@ -185,8 +187,6 @@ Partial Public Class frmManualRoster
 
                 Shift.Splits.Sort(AddressOf clRoster.clRow.CompareSplit)
 
-                RosterV2.Days(d).Published = RosterCloud.rawDays(day).Published
-
                 RosterV2.Days(d).Shifts.Add(Shift)
 
             Next row
@@ -201,6 +201,7 @@ Partial Public Class frmManualRoster
 
         ' This call is required by the designer.
         InitializeComponent()
+        _weekGrids = New C1.Win.C1FlexGrid.C1FlexGrid() {grdWeek1, grdWeek2}
 
         ' SourceRoster keeps the old-format roster as it was passed in; ConvertedRoster is a
         ' separate new-format copy built straight away.
@@ -250,54 +251,57 @@ Partial Public Class frmManualRoster
         dtAllSites.Columns.Add(CStr(LookupString(46654)))
         dtAllSites.Columns.Add(StringTable.StringTable.GetMessageText(43298))
 
-        For n As Integer = 0 To Sites.Count - 1
+        Try
+            For n As Integer = 0 To Sites.Count - 1
 
-            Dim newRow As DataRow = dtAllSites.NewRow()
-            newRow(CStr(LookupString(43298))) = Sites(n).Username
-            newRow(CStr(LookupString(46654))) = If(ObfuscateData, CStr(LookupString(702394)) & n.ToString(), Sites(n).Name)
-            dtAllSites.Rows.Add(newRow)
+                Dim newRow As DataRow = dtAllSites.NewRow()
+                newRow(CStr(LookupString(43298))) = Sites(n).Username
+                newRow(CStr(LookupString(46654))) = If(ObfuscateData, CStr(LookupString(702394)) & n.ToString(), Sites(n).Name)
+                dtAllSites.Rows.Add(newRow)
 
-            If Not SiteNames.ContainsKey(Sites(n).Username) Then
+                If Not SiteNames.ContainsKey(Sites(n).Username) Then
 
-                SiteNames.Add(Sites(n).Username, If(ObfuscateData, StringTable.StringTable.GetMessageText(702394) & n.ToString(), Sites(n).Name))
+                    SiteNames.Add(Sites(n).Username, If(ObfuscateData, StringTable.StringTable.GetMessageText(702394) & n.ToString(), Sites(n).Name))
 
-                'Next line is very important when looking at selectedSite
-                SwitchToSelectedSite(Nothing, Sites(n).Username, _comodFiles.Access)
+                    'Next line is very important when looking at selectedSite
+                    SwitchToSelectedSite(Nothing, Sites(n).Username, _comodFiles.Access)
 
-                'get all settings for selected Site
-                _comodSerialise.ReadSiteSettings(Nothing, False, True, True)
+                    'get all settings for selected Site
+                    _comodSerialise.ReadSiteSettings(Nothing, False, True, True)
 
-                ' A clone is stored because the next site switch overwrites
-                ' _comodFiles.SiteSettings; the same holds for departments and colours below.
-                AllowancesBySite.Add(Sites(n).Username, _comodMain.Clone(Of clSiteSettings.clAllowances)(_comodFiles.SiteSettings.Allowances))
+                    ' A clone is stored because the next site switch overwrites
+                    ' _comodFiles.SiteSettings; the same holds for departments and colours below.
+                    AllowancesBySite.Add(Sites(n).Username, _comodMain.Clone(Of clSiteSettings.clAllowances)(_comodFiles.SiteSettings.Allowances))
 
-                'Get the GarviDexSettings for the site already selected. This has to be NULL
-                Dim v6GarviDex As clGarviDexSettings = Nothing
-                _comodSerialise.ReadGarviDexSettings(True, Nothing, v6GarviDex, False, modSession.enumStatus.OK, True)
+                    'Get the GarviDexSettings for the site already selected. This has to be NULL
+                    Dim v6GarviDex As clGarviDexSettings = Nothing
+                    _comodSerialise.ReadGarviDexSettings(True, Nothing, v6GarviDex, False, modSession.enumStatus.OK, True)
 
-                SiteCloud_Departments.Add(Sites(n).Username, _comodMain.Clone(Of clGarviDexSettings.clDepartments)(v6GarviDex.Departments))
+                    SiteCloud_Departments.Add(Sites(n).Username, _comodMain.Clone(Of clGarviDexSettings.clDepartments)(v6GarviDex.Departments))
 
-                _comodSerialise.ReadColours(Nothing, False, True, True, False)
+                    _comodSerialise.ReadColours(Nothing, False, True, True, False)
 
-                ColourSetsByName.Add(Sites(n).Username, _comodMain.Clone(Of clColours)(_comodFiles.Colours))
+                    ColourSetsByName.Add(Sites(n).Username, _comodMain.Clone(Of clColours)(_comodFiles.Colours))
 
-            End If
+                End If
 
-        Next
+            Next
 
-        Sites = Nothing
+        Finally
+            Sites = Nothing
 
-        'Set the selectedsite to be the current site selected
-        SwitchToSelectedSite(Nothing, strSelectedSiteOriginal, _comodFiles.Access)
+            'Set the selectedsite to be the current site selected
+            SwitchToSelectedSite(Nothing, strSelectedSiteOriginal, _comodFiles.Access)
 
-        'put all database independant settings for this screen
-        _comodFiles.SiteSettings = DBIndependantSettings
+            'put all database independant settings for this screen
+            _comodFiles.SiteSettings = DBIndependantSettings
 
-        'put garvidex Department Settings of the site previously selected.
-        _comodFiles.GarviDex = DBIndependantGarviDex
+            'put garvidex Department Settings of the site previously selected.
+            _comodFiles.GarviDex = DBIndependantGarviDex
 
-        'put back Database independant settings/colours
-        _comodFiles.Colours = DBIndependantColours
+            'put back Database independant settings/colours
+            _comodFiles.Colours = DBIndependantColours
+        End Try
 
         cmbSites.DataSource = dtAllSites
         cmbSites.DisplayMember = CStr(LookupString(552988))

@@ -7,6 +7,7 @@ Partial Public Class frmManualRoster
     ''' </summary>
     Public Sub New(ByVal Roster As ObsaTo.Core.Roster)
         InitializeComponent()
+        _weekGrids = New C1.Win.C1FlexGrid.C1FlexGrid() {grdWeek1, grdWeek2}
         ConvertedRoster = Roster
     End Sub
 
