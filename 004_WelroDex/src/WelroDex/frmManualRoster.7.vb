@@ -102,6 +102,7 @@ Partial Public Class frmManualRoster
         Dim HoldText As String
         Dim CurRow As Integer
         Dim Normal As CellStyle
+        Dim UseAlternate As Boolean = False
 
         If Not WhichGrid.Styles.Contains("Alternate") Then
 
@@ -115,8 +116,8 @@ Partial Public Class frmManualRoster
 
         For CurRow = WhichGrid.Rows.Fixed To WhichGrid.Rows.Count - 1
 
-            ' Every row is compared with the first non-empty "CZ" value. Only rows that differ
-            ' from it are shaded.
+            ' Every row is compared with the "CZ" value of the group before it. Each change of
+            ' value starts a new group, and groups take the shades in turn.
             If HoldText = "" Then
 
                 HoldText = WhichGrid.Item(CurRow, "CZ")
@@ -126,6 +127,13 @@ Partial Public Class frmManualRoster
             Normal = WhichGrid.Styles(StringResources2.StringTable.GetMessageText(702616))
 
             If HoldText <> WhichGrid.Item(CurRow, "CZ") Then
+
+                HoldText = WhichGrid.Item(CurRow, "CZ")
+                UseAlternate = Not UseAlternate
+
+            End If
+
+            If UseAlternate Then
 
                 Normal = WhichGrid.Styles("Alternate")
 
