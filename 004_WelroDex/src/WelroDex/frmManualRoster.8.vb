@@ -98,8 +98,7 @@ Partial Public Class frmManualRoster
         'Add the rows needed for this split.
         RowsToAdd = 2
         If FirstEmptyRow < 0 Then
-            FirstEmptyRow = ToRow
-            RowsToAdd = 1
+            FirstEmptyRow = ToRow + 1
         Else
             ' Keeps three empty rows from FirstEmptyRow for this split, one each for department,
             ' role and times. The loop adds RowsToAdd + 1 rows. With one empty row, RowsToAdd is 1
