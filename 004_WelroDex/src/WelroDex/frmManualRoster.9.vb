@@ -165,8 +165,8 @@ Partial Public Class frmManualRoster
                 App.RosterHelpers.LoadSite(frm, True, New clAccess.Site(), SiteName, True)
             End If
         Else
-            If App.RosterHelpers.LoadSite(frm, True, _comodMain.Clone(Of clAccess.Site)(_comodFiles.Access.Sites(ctr)), _comodFiles.Access.Sites(ctr).Username, True) Then
-                SiteName = _comodFiles.Access.Sites(ctr).Username
+            If ctr >= 0 AndAlso App.RosterHelpers.LoadSite(frm, True, _comodMain.Clone(Of clAccess.Site)(StoredAccess.Sites(ctr)), StoredAccess.Sites(ctr).Username, True) Then
+                SiteName = StoredAccess.Sites(ctr).Username
             Else
                 Return False
             End If
