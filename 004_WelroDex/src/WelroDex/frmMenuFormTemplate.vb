@@ -134,9 +134,9 @@ Public Class frmMenuFormTemplate
     ''' something like it. Each level of SubItems recurses once.
     ''' </summary>
     Friend Sub AddMenuItems(ByVal c As Object, ByVal l As List(Of MenuItem2), ByVal GroupLevel As Integer)
-        Try
-            ' An exception leaves this loop. Entries added before it stay in the menu.
-            For Each m In l
+        ' An exception skips only the entry that raised it. The other entries at this level are still added.
+        For Each m In l
+            Try
                 Dim menuA As New ToolStripMenuItem()
                 menuA.Text = m.MenuText
                 ' Trimming comes before the id is appended, so spaces around the id text are kept.
@@ -155,11 +155,10 @@ Public Class frmMenuFormTemplate
                 If Not m.SubItems Is Nothing AndAlso m.SubItems.Count > 0 Then
                     AddMenuItems(menuA, m.SubItems, GroupLevel + 1)
                 End If
-            Next m
 
-        Catch ex As Exception
-
-        End Try
+            Catch ex As Exception
+            End Try
+        Next m
     End Sub
 
     ''' <summary>
