@@ -140,8 +140,8 @@ Public Class frmMobileClockSettings
         ' Clear Site sets the Tag to "", so the site coordinates stay cleared.
         If txtAddress.Tag <> "" Then
             siteTextArray = txtAddress.Tag.ToString.Split(","c)
-            _comodFiles.SiteSettings.ProximitySiteGPSx = siteTextArray(0)
-            _comodFiles.SiteSettings.ProximitySiteGPSy = siteTextArray(1)
+            _comodFiles.SiteSettings.ProximitySiteGPSx = siteTextArray(0).Trim
+            _comodFiles.SiteSettings.ProximitySiteGPSy = siteTextArray(1).Trim
         End If
 
         For p = 0 To uctDept.usrRows.Count - 1
@@ -156,8 +156,8 @@ Public Class frmMobileClockSettings
                 _comodFiles.Depts.Items(deptIndex).GPSy = ""
             Else
                 proxiTextArray = proxiText.Split(","c)
-                _comodFiles.Depts.Items(deptIndex).GPSx = proxiTextArray(0)
-                _comodFiles.Depts.Items(deptIndex).GPSy = proxiTextArray(1)
+                _comodFiles.Depts.Items(deptIndex).GPSx = proxiTextArray(0).Trim
+                _comodFiles.Depts.Items(deptIndex).GPSy = proxiTextArray(1).Trim
             End If
         Next
         ' Department changes go into the local settings here. Allowances and the proximity type go
@@ -173,8 +173,8 @@ Public Class frmMobileClockSettings
                 _comodFiles.SiteSettings.Allowances(allowanceIndex).GPSy = ""
             Else
                 proxiText2_Array = proxiText2.Split(","c)
-                _comodFiles.SiteSettings.Allowances(allowanceIndex).GPSx = proxiText2_Array(0)
-                _comodFiles.SiteSettings.Allowances(allowanceIndex).GPSy = proxiText2_Array(1)
+                _comodFiles.SiteSettings.Allowances(allowanceIndex).GPSx = proxiText2_Array(0).Trim
+                _comodFiles.SiteSettings.Allowances(allowanceIndex).GPSy = proxiText2_Array(1).Trim
             End If
         Next
 
@@ -214,12 +214,14 @@ Public Class frmMobileClockSettings
                 txtAddress.Text = addrLookup.mLocationAddress
                 txtAddress.Tag = addrLookup.mGPSx & ", " & addrLookup.mGPSy
             End If
+            addrLookup.Dispose()
         Else
             AddrLookup2 = New frmAddrLookup(txtAddress.Text)
             If AddrLookup2.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 txtAddress.Text = AddrLookup2.mLocationAddress
                 txtAddress.Tag = AddrLookup2.mGPSx & ", " & AddrLookup2.mGPSy
             End If
+            AddrLookup2.Dispose()
         End If
     End Sub
     Private Sub uctRole_usrButtonClicked(ByVal ColIndex As Integer, ByVal RowIndex As Integer) Handles uctRole.usrButtonClicked
@@ -232,10 +234,14 @@ Public Class frmMobileClockSettings
         End If
 
         AddrLookup2 = New frmAddrLookup(CStr(uctRole(1, RowIndex).Value))
-        ' A cancelled lookup leaves the row's address and coordinates unchanged.
-        If AddrLookup2.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Exit Sub
-        uctRole(1, RowIndex).Value = AddrLookup2.mLocationAddress
-        uctRole.usrRows(RowIndex).Tag = AddrLookup2.mGPSx & ", " & AddrLookup2.mGPSy
+        Try
+            ' A cancelled lookup leaves the row's address and coordinates unchanged.
+            If AddrLookup2.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+            uctRole(1, RowIndex).Value = AddrLookup2.mLocationAddress
+            uctRole.usrRows(RowIndex).Tag = AddrLookup2.mGPSx & ", " & AddrLookup2.mGPSy
+        Finally
+            AddrLookup2.Dispose()
+        End Try
     End Sub
     Private Sub uctDept_usrButtonClicked(ByVal ColIndex As Integer, ByVal RowIndex As Integer) Handles uctDept.usrButtonClicked
 
@@ -248,10 +254,14 @@ Public Class frmMobileClockSettings
         End If
 
         AddrLookup2 = New frmAddrLookup(CStr(uctDept(1, RowIndex).Value))
-        ' A cancelled lookup leaves the row's address and coordinates unchanged.
-        If AddrLookup2.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Exit Sub
-        uctDept(1, RowIndex).Value = AddrLookup2.mLocationAddress
-        uctDept.usrRows(RowIndex).Tag = AddrLookup2.mGPSx & ", " & AddrLookup2.mGPSy
+        Try
+            ' A cancelled lookup leaves the row's address and coordinates unchanged.
+            If AddrLookup2.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+            uctDept(1, RowIndex).Value = AddrLookup2.mLocationAddress
+            uctDept.usrRows(RowIndex).Tag = AddrLookup2.mGPSx & ", " & AddrLookup2.mGPSy
+        Finally
+            AddrLookup2.Dispose()
+        End Try
 
     End Sub
 End Class
