@@ -117,7 +117,7 @@ Partial Public Class frmMultiSiteTimeSheets
                                 ' A single total over the whole row. It is repeated unchanged on
                                 ' each day row and on the adjustment row for that staff member.
                                 For pc = 0 To TimeSheet.Columns.Count - 1
-                                    TotalPayableHrs += row1.TotalColumnMinutes(pc, "", -1)
+                                    TotalPayableHrs += row1.TotalColumnMinutes(pc, "", -1) / 60
                                 Next
                                 TimeSheet.PayGroups.IndexOfGroup(row1.PayGroup)
 
@@ -229,7 +229,7 @@ Partial Public Class frmMultiSiteTimeSheets
                 End If
             Next
         Catch ex As Exception
-
+            MessageBox.modMessageBox.Show(Me, ex.Message)
         End Try
 
     End Sub
