@@ -138,6 +138,10 @@ Partial Public Class frmMultiSiteTimeSheets
 
                     grid.Cols(colIndex).Visible = Not isBlank
                 Next
+            Else
+                For x = 0 To _columnNames.Count - 1
+                    grid.Cols(_columnNames(x)).Visible = True
+                Next
             End If
 
             grid = Nothing
