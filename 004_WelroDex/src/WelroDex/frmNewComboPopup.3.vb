@@ -9,8 +9,6 @@ Partial Public Class frmNewComboPopup
 
     Private Sub OnPopupLoad(ByVal sender As Object, ByVal e As System.EventArgs)
         Control.CheckForIllegalCrossThreadCalls = False
-        PositionMe()
-
         fpnlList.Visible = False
         fpnlList.AutoScroll = True
         Me.DoubleBuffered = True
@@ -20,6 +18,8 @@ Partial Public Class frmNewComboPopup
             Close()
             Exit Sub
         End If
+
+        PositionMe()
 
         If Me.mParentCombo.CheckBoxes Then
             nlbtnCancel.Visible = False
@@ -41,6 +41,9 @@ Partial Public Class frmNewComboPopup
         For i = 0 To ControlList.Count - 1
             If TypeOf ControlList(i) Is NewButton Then
                 RemoveHandler CType(ControlList(i), NewButton).Click, AddressOf nbClick
+                ControlList(i).Dispose()
+            ElseIf TypeOf ControlList(i) Is NewCheckBox Then
+                RemoveHandler CType(ControlList(i), NewCheckBox).Click, AddressOf nchkCheckChanged
                 ControlList(i).Dispose()
             End If
         Next
@@ -119,7 +122,7 @@ Partial Public Class frmNewComboPopup
             Me.ControlList.Add(c)
             Me.SortedControlList.Add(c)
 
-            str = c.Text.Substring(0, 1).ToUpper()
+            str = If(c.Text.Length > 0, c.Text.Substring(0, 1).ToUpper(), "")
             If Not ControlByText.ContainsKey(str) Then
                 ControlByText.Add(str, New List(Of Control))
             End If
@@ -264,7 +267,11 @@ Partial Public Class frmNewComboPopup
             GetSearchTimer().Enabled = False
             ApplyFilter()
             If Me._checkedIndex >= 0 Then
-                ScrollToControl(Me._checkedIndex)
+                Dim checkedText As String = mParentCombo.GetItemText(mParentCombo.Items(Me._checkedIndex))
+                Dim sortedPos As Integer = SortedControlList.FindIndex(Function(x) x.Text = checkedText)
+                If sortedPos >= 0 Then
+                    ScrollToControl(sortedPos)
+                End If
             End If
         Else
             GetSearchTimer().Enabled = True
