@@ -52,6 +52,9 @@ Namespace WelroDex
 
           SetControlVisible(fpnlList, True)
         Else
+          For Each hiddenControl As Control In HiddenControls
+            hiddenControl.Visible = True
+          Next
           ClearControlList(HiddenControls)
           fpnlList.Visible = False
         End If
@@ -78,8 +81,8 @@ Namespace WelroDex
         CallByName(Sender, StringResources2.StringTable.GetMessageText(28080), CallType.Let, GetButtonHoverColor())
         CallByName(Sender, StringResources2.StringTable.GetMessageText(28102), CallType.Let, GetWhiteColor())
       Else
-        Sender.BackColor = BUTTON_BLUE_HOVER
-        Sender.ForeColor = Color.White
+        Sender.BackColor = GetWhiteColor()
+        Sender.ForeColor = BUTTON_BLUE_HOVER
       End If
       SetmbCheck(Sender, Sender.Checked)
       Call ProcessItemCheckForCombo(Sender, EventArgs.Empty)
