@@ -50,7 +50,7 @@ Public Class frmNewLookAuditSelection
                 ' An empty current username falls back to the session username.
                 TimesheetUtilsv2_0.modAPITimesheetv2_0.List(Me, If(App.RosterHelpers.CurrentUsername = "", Cloud.Session.modSession.Username, App.RosterHelpers.CurrentUsername), ObsaTo.Core.TimesheetType.ORIGINAL, tl, True)
                 For pbuf As Integer = 0 To tl.Count - 1
-                    slist.Add(Format(tl(pbuf).StartDate, "dd MMM yyyy"))
+                    slist.Add(Format(tl(pbuf).StartDate, "yyyy-MM-dd"))
                 Next
                 slist.Sort()
 
@@ -123,33 +123,38 @@ Public Class frmNewLookAuditSelection
 
                     Try
                         ' Items that parse as dates are read as dated rosters. Anything else (a
-                        ' template name) throws here and is handled in the catch, which also runs
-                        ' if ReadRoster itself throws.
+                        ' template name) throws here and is handled in the first catch.
                         SelectedDate = CDate(Me.nllvDates.SelectedItems(0).Text)
                         _comodSerialise.ReadRoster(Me, SelectedDate, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Roster, RosterF, RosterL, RosterP, RosterH, False, True, True, True, True, False)
 
-                    Catch ex As Exception
+                    Catch ex As Exception When Not IsDate(Me.nllvDates.SelectedItems(0).Text)
                         sTemplate = Me.nllvDates.SelectedItems(0).Text
                         _comodSerialise.ReadTemplate(Me, SelectedDate, sTemplate, App.RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, Roster, RosterF, RosterL, RosterP, RosterH, False, True, True, True, True)
                         ' False switches the audit source to the template and changes the window
                         ' title.
                         bAudit = False
+                    Catch ex As Exception
+                        MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
+                        Return
                     End Try
 
                     Dim miA As ObsaTo.Core.AuditList = Nothing
+                    Dim bGotAudit As Boolean = False
                     Select Case bAudit
                         Case True
-                            RosterUtilsv2_0.modAPIRosterv2_0.GetAudit(Me, Cloud.Session.modSession.Username, SelectedDate, miA, True)
+                            bGotAudit = RosterUtilsv2_0.modAPIRosterv2_0.GetAudit(Me, Cloud.Session.modSession.Username, SelectedDate, miA, True)
                         Case Else
-                            RosterUtilsv2_0._Template.modAPITemplate.GetAudit(Me, Cloud.Session.modSession.Username, sTemplate, miA, True)
+                            bGotAudit = RosterUtilsv2_0._Template.modAPITemplate.GetAudit(Me, Cloud.Session.modSession.Username, sTemplate, miA, True)
                     End Select
 
-                    For ctr As Integer = 0 To miA.Items.Count - 1
-                        Dim x As New clAudit.Entry
-                        x.UTCDateTime = miA.Items(ctr).UTCDateTime
-                        _comodMain.DissembleAuditDescription(miA.Items(ctr).Description, x.LocalUser, x.UserName, x.UserDesc, x.Location)
-                        ca.Entries.Add(x)
-                    Next
+                    If bGotAudit Then
+                        For ctr As Integer = 0 To miA.Items.Count - 1
+                            Dim x As New clAudit.Entry
+                            x.UTCDateTime = miA.Items(ctr).UTCDateTime
+                            _comodMain.DissembleAuditDescription(miA.Items(ctr).Description, x.LocalUser, x.UserName, x.UserDesc, x.Location)
+                            ca.Entries.Add(x)
+                        Next
+                    End If
 
                     If bAudit Then
                         sDescr = "Audit Roster - " & SelectedDate.ToString("dd MMM yyyy")
@@ -159,8 +164,9 @@ Public Class frmNewLookAuditSelection
                         sDescr = "Audit Log : " & App.RosterHelpers.DepartmentFilter
                     End If
 
-                    Dim frm As New frmAuditLog(ca, sDescr)
-                    frm.ShowDialog(Me)
+                    Using frm As New frmAuditLog(ca, sDescr)
+                        frm.ShowDialog(Me)
+                    End Using
                     Return
 
                 Case modEnums.enmAuditType.TIMESHEETS
