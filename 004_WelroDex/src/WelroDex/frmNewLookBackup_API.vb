@@ -6,6 +6,7 @@ Public Class frmNewLookBackup_API
     Private str_MasqueradeAs As String
 
     Private bIsBackup As Boolean
+    Private bRunning As Boolean
 
     ''' <summary>
     ''' Set True only by the restore path once every section has been restored.
@@ -36,12 +37,15 @@ Public Class frmNewLookBackup_API
     End Sub
 
     Private Sub nbtCancel_Click(sender As Object, e As EventArgs) Handles nbtCancel.Click
+        If bRunning Then Exit Sub
         Me.Close()
     End Sub
 
 
     Private Sub nbtDone_Click(sender As Object, e As EventArgs) Handles nbtDone.Click
         Dim str_SelectedDate As String
+
+        If bRunning Then Exit Sub
 
         ' MultiSelect is off, so at most one item can be selected.
         If lvwMain.SelectedItems.Count <> 0 Then
@@ -55,170 +59,175 @@ Public Class frmNewLookBackup_API
             Exit Sub
         End If
 
-        If bIsBackup Then
+        bRunning = True
+        Try
+            If bIsBackup Then
 
-            ' DefaultButton2 makes Cancel the default, so pressing Enter does not start the run.
-            If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Are you use you want to restore" & vbNewLine & _
-                            "all non-rostering data for " & _
-                            str_SelectedDate & " ?", MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) _
-                            <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+                pbrMain.Visible = True
 
-            pbrMain.Visible = True
-
-            ' Sections are sent in a fixed order, as the enum names require: the settings group
-            ' first and the rosters group last. Any failure stops the run, and this form does not
-            ' undo sections already sent.
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.MUST_BEGIN_WITH_GARVIDEX_LOCOPTS_USERSETTINGS_LEAVE_MAPPINGS_NOTES, False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            ' Seven sections in steps of 14 reach 84 after the sixth, and 100 is set only once all
-            ' have succeeded.
-            SetProgress(14)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.STAFF, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(28)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.ACCRUALS_AVAILABILITY_SMS_RECEIVED, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(42)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.CLOCKTIMES, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(56)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.PAYDETAILS_PAYGROUPS_PUBHOLS_LOCHOLS, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(70)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.TIMESHEETS_PAYSHEETS, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(84)
-            ' The first boolean flag is True only on the final section, in both backup and
-            ' restore.
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.MUST_END_WITH_ROSTERS_ROTATIONS_TEMPLATES_PUBLISHED, _
-                        True, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            pbrMain.Value = 100
-
-            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Backup Successful!", MsgBoxStyle.OkOnly, Nothing)
-            Me.Close()
-            pbrMain.Visible = False
-
-        Else
-            pbrMain.Visible = True
-
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.MUST_BEGIN_WITH_GARVIDEX_LOCOPTS_USERSETTINGS_LEAVE_MAPPINGS_NOTES, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            ' Restore steps by 13 up to 78 and then stops at 90, leaving room for the account
-            ' lookup and demo setup.
-            SetProgress(13)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                ' Sections are sent in a fixed order, as the enum names require: the settings group
+                ' first and the rosters group last. Any failure stops the run, and this form does not
+                ' undo sections already sent.
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.MUST_BEGIN_WITH_GARVIDEX_LOCOPTS_USERSETTINGS_LEAVE_MAPPINGS_NOTES, False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                ' Seven sections in steps of 14 reach 84 after the sixth, and 100 is set only once all
+                ' have succeeded.
+                SetProgress(14)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
                             str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.STAFF, _
                             False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(26)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.ACCRUALS_AVAILABILITY_SMS_RECEIVED, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(39)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.CLOCKTIMES, _
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(28)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.ACCRUALS_AVAILABILITY_SMS_RECEIVED, _
                             False, False) Then
-
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(52)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.PAYDETAILS_PAYGROUPS_PUBHOLS_LOCHOLS, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(65)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
-                        str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.TIMESHEETS_PAYSHEETS, _
-                        False, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            SetProgress(78)
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(42)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.CLOCKTIMES, _
+                            False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(56)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.PAYDETAILS_PAYGROUPS_PUBHOLS_LOCHOLS, _
+                            False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(70)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.TIMESHEETS_PAYSHEETS, _
+                            False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(84)
+                ' The first boolean flag is True only on the final section, in both backup and
+                ' restore.
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Backup(Me, str_Email, _
                             str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.MUST_END_WITH_ROSTERS_ROTATIONS_TEMPLATES_PUBLISHED, _
                             True, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-            pbrMain.Value = 90
-
-            Dim tmpAuth As SecurityUtilsv2_0.modAPISecurityv2_0.AuthDetails = Nothing
-
-            ' The account is fetched again after the restore. Items(0) must exist, since its user
-            ' type decides the next branch.
-            If Not SecurityUtilsv2_0.modAPISecurityv2_0.GetAPIKeysAndSecrets(Me, str_Email, str_Password, str_MasqueradeAs, "", tmpAuth, True, False) Then
-                pbrMain.Visible = False
-                Exit Sub
-            End If
-
-            ' Reading first means the write starts from the stored settings, not from values held
-            ' in memory.
-            _comodSerialise.ReadLocationSettings()
-            _comodFiles.AppCredentials.UserType = tmpAuth.Items(0).UserType
-            _comodSerialise.WriteLocationSettings()
-
-            If tmpAuth.Items(0).UserType <> SecurityUtilsv2_0.UserType.DEMO_BRIDATO Then
-                pbrMain.Value = 100
-                MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Restore Successful!", MsgBoxStyle.OkOnly, Nothing)
-                retCloseApp = True
-                Me.Close()
-            Else
-                Dim strError As String = ""
-                ' SetupDemoAccount shows its own success message, so only failures are reported
-                ' here.
-                If Not SetupDemoAccount(strError) Then
-                    pbrMain.Value = 100
-                    If strError = "" Then
-                        MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
-                    Else
-                        MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & strError & "", MsgBoxStyle.OkOnly, Nothing)
-                    End If
+                    pbrMain.Visible = False
+                    Exit Sub
                 End If
-                ' The caller is told to close the app even when the demo setup fails, because the
-                ' restore itself has completed.
-                retCloseApp = True
-                Me.Close()
-            End If
-            pbrMain.Visible = False
+                pbrMain.Value = 100
 
-        End If
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Backup Successful!", MsgBoxStyle.OkOnly, Nothing)
+                Me.Close()
+                pbrMain.Visible = False
+
+            Else
+                ' DefaultButton2 makes Cancel the default, so pressing Enter does not start the run.
+                If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Are you use you want to restore" & vbNewLine & _
+                                "all non-rostering data for " & _
+                                str_SelectedDate & " ?", MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, Nothing) _
+                                <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+
+                pbrMain.Visible = True
+
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.MUST_BEGIN_WITH_GARVIDEX_LOCOPTS_USERSETTINGS_LEAVE_MAPPINGS_NOTES, _
+                            False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                ' Restore steps by 13 up to 78 and then stops at 90, leaving room for the account
+                ' lookup and demo setup.
+                SetProgress(13)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                                str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.STAFF, _
+                                False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(26)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.ACCRUALS_AVAILABILITY_SMS_RECEIVED, _
+                            False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(39)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.CLOCKTIMES, _
+                                False, False) Then
+
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(52)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.PAYDETAILS_PAYGROUPS_PUBHOLS_LOCHOLS, _
+                            False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(65)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                            str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.TIMESHEETS_PAYSHEETS, _
+                            False, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                SetProgress(78)
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.Restore(Me, str_Email, _
+                                str_Password, str_MasqueradeAs, str_SelectedDate, ObsaTo.Core.BackupCollection.MUST_END_WITH_ROSTERS_ROTATIONS_TEMPLATES_PUBLISHED, _
+                                True, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+                pbrMain.Value = 90
+
+                Dim tmpAuth As SecurityUtilsv2_0.modAPISecurityv2_0.AuthDetails = Nothing
+
+                ' The account is fetched again after the restore. Items(0) must exist, since its user
+                ' type decides the next branch.
+                If Not SecurityUtilsv2_0.modAPISecurityv2_0.GetAPIKeysAndSecrets(Me, str_Email, str_Password, str_MasqueradeAs, "", tmpAuth, True, False) Then
+                    pbrMain.Visible = False
+                    Exit Sub
+                End If
+
+                ' Reading first means the write starts from the stored settings, not from values held
+                ' in memory.
+                _comodSerialise.ReadLocationSettings()
+                _comodFiles.AppCredentials.UserType = tmpAuth.Items(0).UserType
+                _comodSerialise.WriteLocationSettings()
+
+                If tmpAuth.Items(0).UserType <> SecurityUtilsv2_0.UserType.DEMO_BRIDATO Then
+                    pbrMain.Value = 100
+                    MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Restore Successful!", MsgBoxStyle.OkOnly, Nothing)
+                    retCloseApp = True
+                    Me.Close()
+                Else
+                    Dim strError As String = ""
+                    ' SetupDemoAccount shows its own success message, so only failures are reported
+                    ' here.
+                    If Not SetupDemoAccount(strError) Then
+                        pbrMain.Value = 100
+                        If strError = "" Then
+                            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
+                        Else
+                            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & strError & "", MsgBoxStyle.OkOnly, Nothing)
+                        End If
+                    End If
+                    ' The caller is told to close the app even when the demo setup fails, because the
+                    ' restore itself has completed.
+                    retCloseApp = True
+                    Me.Close()
+                End If
+                pbrMain.Visible = False
+
+            End If
+        Finally
+            bRunning = False
+        End Try
     End Sub
 
     ''' <summary>
@@ -284,18 +293,30 @@ Public Class frmNewLookBackup_API
                     If Not bFound Then
                         For iNew As Integer = 0 To tmpNewStaff.Items.Count - 1
                             If Not tmpNewStaff.Items(iNew).TerminationDate.[Set] Then
+                                Dim bOldAllowMobileClock = tmpNewStaff.Items(iNew).AllowMobileClock
+                                Dim strOldMobileClockUsername = tmpNewStaff.Items(iNew).MobileClockUsername
+                                Dim strOldEmail = tmpNewStaff.Items(iNew).Email
+                                Dim strOldFirstName = tmpNewStaff.Items(iNew).FirstName
+                                Dim strOldSurname = tmpNewStaff.Items(iNew).Surname
+                                Dim bOldUseLogBook = tmpNewStaff.Items(iNew).UseLogBook
                                 tmpNewStaff.Items(iNew).AllowMobileClock = True
                                 tmpNewStaff.Items(iNew).MobileClockUsername = str_Email
                                 tmpNewStaff.Items(iNew).Email = str_Email
                                 tmpNewStaff.Items(iNew).FirstName = ""
                                 tmpNewStaff.Items(iNew).Surname = ""
                                 tmpNewStaff.Items(iNew).UseLogBook = True
-                                lMongoId = tmpNewStaff.Items(iNew).Mongo_Id
                                 If oAPI.UpdateStaff("", .Name, tmpOldStaff, tmpNewStaff, New ObsaTo.Core.LocalCopyRefresh(False), New List(Of String), strError) Then
+                                    lMongoId = tmpNewStaff.Items(iNew).Mongo_Id
                                     strSiteName = tmpSettings.Sites(0).FullSiteName
                                     strLocationName = .Name
                                     Exit For
                                 End If
+                                tmpNewStaff.Items(iNew).AllowMobileClock = bOldAllowMobileClock
+                                tmpNewStaff.Items(iNew).MobileClockUsername = strOldMobileClockUsername
+                                tmpNewStaff.Items(iNew).Email = strOldEmail
+                                tmpNewStaff.Items(iNew).FirstName = strOldFirstName
+                                tmpNewStaff.Items(iNew).Surname = strOldSurname
+                                tmpNewStaff.Items(iNew).UseLogBook = bOldUseLogBook
                             End If
                         Next
                     End If
@@ -334,14 +355,16 @@ Public Class frmNewLookBackup_API
         modSportal.SendSiteSettings(modSportal.SiteCodeForSportal(), _comodFiles.SiteSettings)
 
         Dim bUpdateOK As Boolean = False
+        Dim strUpdateError As String = ""
         ' Runs on the progress dialog's worker. bUpdateOK is captured by the lambda and is read
         ' only after ShowDialog returns.
         Dim tsUpdate As Threading.ThreadStart = Sub()
-                                                     bUpdateOK = modSportal.Send_UpdateStaffForSportal(modSportal.SiteCodeForSportal(), ErrorToString())
+                                                     bUpdateOK = modSportal.Send_UpdateStaffForSportal(modSportal.SiteCodeForSportal(), strUpdateError)
                                                  End Sub
         Dim frmProgress As Form = New ProgressDlg("", tsUpdate, True)
         Helpers2.SkinModule.SkinFormAndFitScreen(frmProgress, True)
         frmProgress.ShowDialog()
+        If Not bUpdateOK Then strError = strUpdateError
 
         ' These portal writes run whether or not the staff update succeeded. Only bUpdateOK
         ' decides the return value.
