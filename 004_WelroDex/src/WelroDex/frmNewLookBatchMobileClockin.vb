@@ -383,7 +383,7 @@ Partial Public Class frmNewLookBatchMobileClockin
                 BusinessName = If(_comodFiles.UserSettings.BusinessName <> "", _comodFiles.UserSettings.BusinessName, _comodFiles.GarviDex.RegLine1)
                 Message = VbInteropHelpers.BuildRequestTemplate(FirstName, BusinessName, EmailAddress)
 
-                Dim newmail As New Core.EmailMessage(SetEmailAddress, EmailAddress, "Weekly Paychecque Details", Message, "", "", "", False)
+                Dim newmail As New Core.EmailMessage(SetEmailAddress, EmailAddress, "Webtimer App Login Details", Message, "", "", "", False)
                 Emailmessages.Add(newmail)
             End If
 
@@ -402,10 +402,11 @@ Partial Public Class frmNewLookBatchMobileClockin
 
         If AtLeastOneSave Then
             If Emailmessages.Count > 0 Then
-                Dim newBatchEmailForm As New frmSendEmail(Emailmessages)
-                newBatchEmailForm.ShowDialog(Me)
+                Using newBatchEmailForm As New frmSendEmail(Emailmessages)
+                    newBatchEmailForm.ShowDialog(Me)
 
-                retMessage = retMessage & "Emails Sent: " & newBatchEmailForm.retMessagesSent.ToString & "."
+                    retMessage = retMessage & "Emails Sent: " & newBatchEmailForm.retMessagesSent.ToString & "."
+                End Using
             End If
 
             MessageBoxCompat.ShowMessage(Me, retMessage, MsgBoxStyle.OkOnly, "Batch Selection")
