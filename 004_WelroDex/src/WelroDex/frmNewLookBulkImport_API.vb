@@ -125,7 +125,7 @@ Partial Public Class frmNewLookBulkImport_API
 
         nlvUpdate.Visible = nssMain(False).StartsWith("Update")
 
-        nlvDelete.Visible = nssMain(False).StartsWith("Total")
+        nlvDelete.Visible = nssMain(False).StartsWith("Total") AndAlso Not nssMain(False).StartsWith("Total staff on file")
 
         nlvInvalid.Visible = nssMain(False).StartsWith("Total staff on file")
 
