@@ -105,8 +105,6 @@ Partial Public Class frmNewLookClockListForRoster
                 SubItemIndex = 0
         End Select
 
-        SubItemIndex = -1
-
         lvi.SubItems.Add(Person.DisplayName & If(SubItemIndex = -1, CStr(GetObjectById(114552)), SubItemIndex.ToString(CStr(GetObjectById(80660))))).Tag = Person.Identifier
 
         Person = Nothing
@@ -196,6 +194,7 @@ Partial Public Class frmNewLookClockListForRoster
                     If Not frmAdminScreen.IsDisposed Then
                         frmAdminScreen.ShowDialog(Me)
                     End If
+                    frmAdminScreen.Dispose()
 
                 Else
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(211308), MsgBoxStyle.OkOnly, Nothing)
@@ -295,6 +294,7 @@ Partial Public Class frmNewLookClockListForRoster
             frmPrintOptions.ShowDialog(Me)
 
             RemoveHandler frmPrintOptions.ShiftsChanged, AddressOf RosterPrinting3.PrintReports.AddPerItemSections
+            frmPrintOptions.Dispose()
 
         Else
             ' When the print sections cannot be built, nothing is printed and only this message is
