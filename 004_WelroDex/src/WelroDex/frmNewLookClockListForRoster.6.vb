@@ -73,7 +73,7 @@ Partial Public Class frmNewLookClockListForRoster
         NOT_OVERTIME = 0
         OVER_HOURS = 1
         BEFORE_TIME = 2
-        AFTER_TIME = 3
+        AFTER_TIME = 4
     End Enum
 
     ''' <summary>
