@@ -24,14 +24,14 @@ Public Class frmNewLookEditTravelLogBook
             End If
         Next
 
-        Call objUtils.MakeSel(staff)
+        Dim sStaffSel As String = objUtils.MakeSel(staff)
 
         Dim sqlStaff As String
 
 
         'set up the sql to go off to sportal
         sqlStaff = "Select DailyLogBook.*, Staff.Name From DailyLogBook, Staff Where DailyLogBook.Code = Staff.Code"
-        sqlStaff += " AND DailyLogBook.Code in " & objUtils.Squote(Username) & " and Date >= '@StartDate' and Date <= '@EndDate'"
+        sqlStaff += " AND DailyLogBook.Code in " & sStaffSel & " and Date >= '@StartDate' and Date <= '@EndDate'"
         If Debugger.IsAttached Then StartDate = CDate("3/31/2016")
 
         tblLogBook = Get_SportalTable(sqlStaff.Replace("@StartDate", Format(StartDate, "")).Replace("@EndDate", Format(EndDate, "")))
@@ -126,8 +126,8 @@ Public Class frmNewLookEditTravelLogBook
         sSQL += " If Exists(Select UserName from Kiosk_Version where UserName = '@AccessUser') " & vbCrLf
         sSQL += "update Kiosk_Version SET LogBookDataVersion='3', LastDate = '@LastDate' where UserName = '@AccessUser'" & vbCrLf
         sSQL += " else INSERT INTO Kiosk_Version ([LastDate],[UserName],[DatabaseVersion],[LogBookDataVersion],[SystemType]) VALUES ('@LastDate','@AccessUser',0,3,0) " & vbCrLf
-        sSQL += " update DailyLogBook set Notes = '@Notes', ModUser = '@ModUser', ModDate = '@ModDate' where Code = '@Code' " & vbCrLf
-        sSQL += "if @@rowcount = 0 insert DailyLogBook (Code, Notes, ModUser, ModDate) Values('@Code', '@Notes', '@ModUser', '@ModDate') " & vbCrLf
+        sSQL += " update DailyLogBook set Notes = '@Notes', ModUser = '@ModUser', ModDate = '@ModDate' where Code = '@Code' and Date = '@Date' " & vbCrLf
+        sSQL += "if @@rowcount = 0 insert DailyLogBook (Code, Date, Notes, ModUser, ModDate) Values('@Code', '@Date', '@Notes', '@ModUser', '@ModDate') " & vbCrLf
         sSQL += "COMMIT" & vbCrLf
 
         sUpdate = ""
@@ -157,8 +157,9 @@ Public Class frmNewLookEditTravelLogBook
                 'Update Log Book Data to Sportal
                 sRow = sSQL
                 sRow = sRow.Replace("@Code", sCode.ToString().Replace("'", "''"))
+                sRow = sRow.Replace("@Date", Format(CDate(sDate), "yyyyMMdd"))
                 sRow = sRow.Replace("@ModUser", Username.Replace("'", "''"))
-                sRow = sRow.Replace("@Notes", CStr(sNotes).Replace("'", "''"))
+                sRow = sRow.Replace("@Notes", Convert.ToString(sNotes).Replace("'", "''"))
                 sRow = sRow.Replace("@LastDate", Now.ToString(""))
                 sRow = sRow.Replace("@ModDate", sValue)
                 sRow = sRow.Replace("@AccessUser", _comodFiles.Access.UserName.Replace("'", "''"))
@@ -180,7 +181,7 @@ Public Class frmNewLookEditTravelLogBook
         Me.Close()
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs)
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
         NewTitleBar1.SetControlBoxVisibility(True, False, True, True)
     End Sub
 End Class
