@@ -172,7 +172,7 @@ repeat:
             ClosedValue = StringTable.StringTable.GetMessageText(868016)
         End If
 
-        OpenDateText = FormatNiceDate(OpenToDate, True, False, True, True, True, TimeZoneInfo.FindSystemTimeZoneById(TimeZone.CurrentTimeZone.StandardName.ToString))
+        OpenDateText = FormatNiceDate(OpenToDate, True, False, True, True, True, TimeZoneInfo.Local)
 
         ClosedValue = ClosedValue & StringTable.StringTable.GetMessageText(868088) & OpenDateText
 
@@ -285,8 +285,8 @@ repeat:
             mailString = "helpdesk@support.example?Subject=" & sitecode
 
             Process.Start("mailto:" & mailString)
-        Catch
-
+        Catch ex As Exception
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
 
 
@@ -371,7 +371,10 @@ repeat:
 
             accessCode = Helpers2.SkinModule.PromptInput(StringTable.StringTable.GetMessageText(868440), StringTable.StringTable.GetMessageText(868604), "")
 
-            If accessCode = "" Then Return
+            If accessCode = "" Then
+                wc.Dispose()
+                Return
+            End If
 
             downloadComplete = True
 
@@ -383,7 +386,7 @@ repeat:
 
             End Try
 
-            wc.DownloadFileAsync(New Uri(StringTable.StringTable.GetMessageText(868642) & System.Net.WebUtility.HtmlEncode(App.RosterHelpers.HeaderTitle & " - " & App.RosterHelpers.HeaderSubtitle) & StringTable.StringTable.GetMessageText(869712) & modSession.Username & StringTable.StringTable.GetMessageText(869712) & System.Net.WebUtility.HtmlEncode(accessCode) & StringTable.StringTable.GetMessageText(869722)), downloadFile)
+            wc.DownloadFileAsync(New Uri(StringTable.StringTable.GetMessageText(868642) & Uri.EscapeDataString(App.RosterHelpers.HeaderTitle & " - " & App.RosterHelpers.HeaderSubtitle) & StringTable.StringTable.GetMessageText(869712) & Uri.EscapeDataString(modSession.Username) & StringTable.StringTable.GetMessageText(869712) & Uri.EscapeDataString(accessCode) & StringTable.StringTable.GetMessageText(869722)), downloadFile)
 
             Do Until downloadComplete
                 My.Application.DoEvents()
@@ -397,6 +400,8 @@ repeat:
 
 
     Private Sub DownloadFile_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+        DirectCast(sender, System.Net.WebClient).Dispose()
+
         ' work out any error
         If Not e.Error Is Nothing Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, e.Error.Message, MsgBoxStyle.OkOnly, Nothing)
