@@ -76,6 +76,10 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
 
             _selectedSiteName = AppSettings.Sites(SiteIndex).SiteName
 
+            If (_selectedSiteName = StringResources2.StringTable.GetMessageText(25274)) Then
+                _selectedSiteName = WelroDex.Cloud.Session.modSession.Username
+            End If
+
         End If
 
         If (IncludeRoles) Then
