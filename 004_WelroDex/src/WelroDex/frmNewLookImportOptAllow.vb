@@ -160,7 +160,7 @@ Public Class frmNewLookImportOptAllow
         End If
 
         ' Loaded here so that names already set up can be left out of the grid.
-        _comodSerialise.ReadUserSettingsAPI2_0(Nothing, CurrentUser, DefaultOptAllow, AllOptAllow, True, False)
+        _comodSerialise.ReadUserSettingsAPI2_0(Nothing, CurrentUser, DefaultOptAllow, AllOptAllow, True, GarviDex.CentralisedPayrollBureau AndAlso GarviDex.ThisLocationIsPayrollBureau)
 
         ' Only the VIEWPOINT format fills the grid. Other formats leave it empty, so Done just
         ' closes.
