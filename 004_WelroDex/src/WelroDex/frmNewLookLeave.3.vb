@@ -43,12 +43,12 @@ Partial Public Class frmNewLookLeave
     End Sub
 
     ''' <summary>
-    ''' Only DaysAcross is capped at 31. DaysDown grows by the same step without a check of its own.
+    ''' Only DaysAcross is capped at 31. DaysDown grows by the same step while it is below 20.
     ''' </summary>
     Private Sub GrowCalendarDays(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nlbtnmoredays.Click
         If nlcMain._DaysAcross < 31 Then
             nlcMain._DaysAcross += 1
-            nlcMain._DaysDown += 1
+            If nlcMain._DaysDown < 20 Then nlcMain._DaysDown += 1
         End If
         CalSizeChanged()
     End Sub
@@ -62,12 +62,12 @@ Partial Public Class frmNewLookLeave
     End Sub
 
     ''' <summary>
-    ''' Only DaysAcross is kept at 3 or more. DaysDown shrinks by the same step.
+    ''' Only DaysAcross is kept at 3 or more. DaysDown shrinks by the same step while it is above 2.
     ''' </summary>
     Private Sub CDR_DaysDown_Less_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If nlcMain._DaysAcross > 3 Then
             nlcMain._DaysAcross -= 1
-            nlcMain._DaysDown -= 1
+            If nlcMain._DaysDown > 2 Then nlcMain._DaysDown -= 1
         End If
         CalSizeChanged()
     End Sub
