@@ -127,7 +127,7 @@ Partial Public Class frmNewLookMain
                                 For index As Integer = 1 To cboOptions.Items.Count - 1
                                     departments.Add(CStr(cboOptions.Items(index)))
                                 Next
-                            ElseIf cboOptions.Items.Count <> 0 AndAlso Not cboOptions.Items(0) = "" Then
+                            ElseIf selectedIndex <> -1 AndAlso cboOptions.Items.Count <> 0 AndAlso Not cboOptions.Items(0) = "" Then
                                 departments.Add(CStr(cboOptions.Items(selectedIndex)))
                             End If
 
