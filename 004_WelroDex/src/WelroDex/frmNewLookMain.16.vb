@@ -51,6 +51,7 @@ Partial Public Class frmNewLookMain
     Private Sub ShowAlertsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nnoNotify.Click
         Dim frmA As New frmNewLookAlerts(_alerts)
         frmA.ShowDialog(Me)
+        frmA.Dispose()
     End Sub
 
     Private Sub LoadRosterView(ByVal blnOption1 As Boolean, ByVal blnOption2 As Boolean, ByVal blnOption3 As Boolean, ByVal blnOption4 As Boolean) Handles TemplateListForm.CreateClicked
