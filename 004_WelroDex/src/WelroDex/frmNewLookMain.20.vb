@@ -113,10 +113,9 @@ Partial Public Class frmNewLookMain
                 End If
 
             Case "MenuEmployeesImportAccruals"
-                ' Static, so the site list is built only on the first call that gets past the Tag
-                ' check. Later calls reuse it, and its indexes refer to GarviDex.Sites as it was
-                ' when the list was built.
-                Static _cachedSites As List(Of frmSelectSite.clSite) = Nothing
+                ' The site list is built on each call that gets past the Tag check, so its indexes
+                ' refer to GarviDex.Sites as it is when the picker opens.
+                Dim _cachedSites As List(Of frmSelectSite.clSite) = Nothing
 
                 Dim isParallel As Boolean = False
                 Dim ls As clGarviDexSettings = Clone(Of clGarviDexSettings)(GarviDex)
