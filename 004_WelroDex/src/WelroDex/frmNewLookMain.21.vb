@@ -40,7 +40,7 @@ Partial Public Class frmNewLookMain
                     exportSettings = ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(_comodFiles.GlobalSettings)
                 End If
 
-                If _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
+                If x.PayrollFormat = modEnums.enmPayrollFormat.ATTACHE_SINGLE_FILE Then
                     Dim fAb As New frmAttache(parallelsMode, exportSettings)
                     fAb.ShowDialog(Me)
                 Else
