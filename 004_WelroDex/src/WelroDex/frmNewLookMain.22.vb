@@ -56,9 +56,9 @@ Partial Public Class frmNewLookMain
 
         RowIndex = -1
         SiteName = ""
-        ' Static, so the site list is built on the first site-selection import and reused on later
-        ' calls. Sites added or layouts changed after that are not picked up.
-        Static _cachedSitesList As List(Of frmSelectSite.clSite) = Nothing
+        ' The site list is built afresh on each site-selection import, so sites added or layouts
+        ' changed since the last call are picked up.
+        Dim _cachedSitesList As List(Of frmSelectSite.clSite) = Nothing
         IsParallelPayroll = False
 
         'LSS will hold all of the site settings needed for the import
