@@ -117,9 +117,11 @@ Namespace WelroDex
                     End With
                 Next
 
-                ' Assumes at least one site row was added. This is the default when no batch or
+                ' Taken from the first site row, if any. This is the default when no batch or
                 ' site choice overrides it.
-                strCompanyFileName = lvSites.Items(0).SubItems(1).Text
+                If lvSites.Items.Count > 0 Then
+                    strCompanyFileName = lvSites.Items(0).SubItems(1).Text
+                End If
 
                 ' The first row whose batch matches the chosen batch supplies the file. For a site
                 ' with a separate-payroll main site, the main site's batch and code are used. If
