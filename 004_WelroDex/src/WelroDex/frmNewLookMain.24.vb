@@ -22,14 +22,16 @@ Partial Public Class frmNewLookMain
             SetStaticFlag(False)
             DeleteAutoSave()
 
-            Dim frmLogin As New LoginDialogs.LoginForm(False, False, False)
+            Using frmLogin As New LoginDialogs.LoginForm(False, False, False)
 
-            frmLogin.ShowDialog(Me)
-            ' A completed login closes this window and skips all of the reload steps below.
-            If frmLogin._loginCompleted Then
-                Me.Close()
-                Exit Sub
-            End If
+                frmLogin.ShowDialog(Me)
+                ' _loginCompleted stays True unless the login went through, so a cancelled login closes
+                ' this window and skips all of the reload steps below.
+                If frmLogin._loginCompleted Then
+                    Me.Close()
+                    Exit Sub
+                End If
+            End Using
 
             LoadSiteList()
 
