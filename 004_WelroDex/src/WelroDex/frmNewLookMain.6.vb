@@ -91,6 +91,7 @@ Partial Public Class frmNewLookMain
                             If SaveConfiguration(defPDfFN) Then
                                 ShowMessage(Me, GetResourceByIndex(781794), GetResourceByIndex(143256))
                                 Me.Close()
+                                Exit Sub
                             End If
 
                         End If
