@@ -235,6 +235,7 @@ Partial Public Class frmNewLookMessageCentre
                     Lvi.Tag = Dr
                     lvwNotes.Items.Add(Lvi)
                 Catch ex As Exception
+                    _comodMain.LogError(ex, "")
                 End Try
 
             Next
