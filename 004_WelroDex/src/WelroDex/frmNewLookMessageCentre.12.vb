@@ -114,11 +114,8 @@ Partial Public Class frmNewLookMessageCentre
 
     Public Function SportalStaffCodeList(ByVal NotesId As String) As List(Of String)
 
-        ' Rows are limited to the current session user as well as this note, so every code
-        ' returned is that user's.
-        Dim NoteStaff As DataTable = modSportal.Get_SportalTable("SELECT *FROM Sportal_nOTES_Staff WHERE Staff_Code = " &
-                                        _sqlUtils.Squote(Cloud.Session.modSession.Username) &
-                                     " AND Notes_Id = " &
+        ' Rows are limited to this note, so every code returned is one of the note's assigned staff.
+        Dim NoteStaff As DataTable = modSportal.Get_SportalTable("SELECT *FROM Sportal_nOTES_Staff WHERE Notes_Id = " &
                                    _sqlUtils.Squote(NotesId))
 
         Dim NoteStaffCodeList As New List(Of String)
