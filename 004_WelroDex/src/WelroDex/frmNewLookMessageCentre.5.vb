@@ -206,20 +206,21 @@ Partial Public Class frmNewLookMessageCentre
 
     Private Sub AddAttachment(sender As Object, e As System.EventArgs)
 
-        Dim fd As New OpenFileDialog
-        fd.Multiselect = True
+        Using fd As New OpenFileDialog
+            fd.Multiselect = True
 
-        ' If the dialog is cancelled, the attachment list is left unchanged.
-        If fd.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
+            ' If the dialog is cancelled, the attachment list is left unchanged.
+            If fd.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
 
-        Dim files As String() = fd.FileNames
-        For Each file_element As String In files
-            ' Paths already in the list are skipped, so a file can only be attached once. The list
-            ' is created on the first add.
-            If _attachmentPaths IsNot Nothing AndAlso _attachmentPaths.Contains(file_element) Then Continue For
-            If _attachmentPaths Is Nothing Then _attachmentPaths = New List(Of String)
-            _attachmentPaths.Add(file_element)
-        Next
+            Dim files As String() = fd.FileNames
+            For Each file_element As String In files
+                ' Paths already in the list are skipped, so a file can only be attached once. The
+                ' list is created on the first add.
+                If _attachmentPaths IsNot Nothing AndAlso _attachmentPaths.Contains(file_element) Then Continue For
+                If _attachmentPaths Is Nothing Then _attachmentPaths = New List(Of String)
+                _attachmentPaths.Add(file_element)
+            Next
+        End Using
 
         LoadAttachments()
 
