@@ -32,7 +32,7 @@ Partial Public Class frmNewLookPayroll_API
                 Global.MessageDialogs.MessageBoxCompat.ShowMessage(Me, ResStrings.strLoadDataNoStaffFound, MsgBoxStyle.OkOnly, Nothing)
             Else
                 If objMultiplePayslips.Sections.Count > 0 Then
-                    Dim dlgTitle As String = ResStrings.strNewMultiplePayslips & Format(dtpEndingOn.Value.ToShortDateString, ResStrings.strMultiPayslipTitleFormat)
+                    Dim dlgTitle As String = ResStrings.strNewMultiplePayslips & Format(dtpEndingOn.Value, ResStrings.strMultiPayslipTitleFormat)
                     Dim dlg As New Global.DepartmentPrinting.PrintOptionsForm(Global.StringTable.StringTable.GetMessageText(310908), _
                         Global.StringTable.StringTable.GetMessageText(310908), dlgTitle, objMultiplePayslips, New CustomisedAward(), _
                         False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
