@@ -7,6 +7,7 @@ Public Class frmNewLookPubHolsArea
         ' the area text.
         Dim frmProps As New frmNewLookSettingsPublicHolidays(sender.Name)
         frmProps.ShowDialog(Me)
+        frmProps.Dispose()
         Me.Close()
 
     End Sub
