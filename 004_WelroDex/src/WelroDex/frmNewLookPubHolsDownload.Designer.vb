@@ -400,7 +400,7 @@ Partial Class frmNewLookPubHolsDownload
         Me.nbtNZ.Font = New System.Drawing.Font("MS PGothic", 9.749999!, System.Drawing.FontStyle.Bold)
         Me.nbtNZ.Highlight = False
         Me.nbtNZ.InvertBorder = False
-        Me.nbtNZ.Location = New System.Drawing.Point(49, 573)
+        Me.nbtNZ.Location = New System.Drawing.Point(49, 495)
         Me.nbtNZ.Name = "nbtNZ"
         Me.nbtNZ.OverrideButtonColours = False
         Me.nbtNZ.OverrideInactiveTextColour = System.Drawing.Color.Transparent
