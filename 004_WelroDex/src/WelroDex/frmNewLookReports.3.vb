@@ -135,10 +135,11 @@ Partial Public Class frmNewLookReports
 
             If reportsMenu IsNot Nothing Then
                 For i As Integer = 0 To reportsMenu.DropDownItems.Count - 1
-                    ' Every item under the group must be a ToolStripMenuItem; DirectCast throws
-                    ' InvalidCastException on any other kind of item. Passing False here lets a
-                    ' plain report item count without children of its own.
-                    If VisibleAndHasItems(DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem), False) Then
+                    ' Items under the group that are not ToolStripMenuItems, such as separators,
+                    ' are skipped. Passing False here lets a plain report item count without
+                    ' children of its own.
+                    If TypeOf reportsMenu.DropDownItems(i) Is ToolStripMenuItem AndAlso
+                        VisibleAndHasItems(DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem), False) Then
                         ' The parent stays listed only until one of its children qualifies. A sub
                         ' menu with 3 children, 2 of them checked and enabled, gives 2 buttons and
                         ' none for itself. If no child qualifies, the sub menu gets one button of
@@ -150,7 +151,7 @@ Partial Public Class frmNewLookReports
                             DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem).DropDownItems.Count > 0 Then
                             ' Only one level is expanded; items nested deeper are never shown.
                             For j As Integer = 0 To DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem).DropDownItems.Count - 1
-                                If TypeOf DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem).DropDownItems(j) Is ToolStripItem AndAlso
+                                If TypeOf DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem).DropDownItems(j) Is ToolStripMenuItem AndAlso
                                     VisibleAndHasItems(DirectCast(DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem).DropDownItems(j), ToolStripMenuItem), False) Then
                                     menuItems.Add(DirectCast(DirectCast(reportsMenu.DropDownItems(i), ToolStripMenuItem).DropDownItems(j), ToolStripMenuItem))
                                     addParent = False
