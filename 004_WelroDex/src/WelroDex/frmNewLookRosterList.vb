@@ -102,6 +102,12 @@ Public Class frmNewLookRosterList
 
         Me.TemplateNames = TemplateNames
 
+        For k As Integer = pnlPreviousRosters.Controls.Count - 1 To 0 Step -1
+            If TypeOf pnlPreviousRosters.Controls(k) Is NewRosterDatePicker Then pnlPreviousRosters.Controls(k).Dispose()
+        Next
+        For k As Integer = pnlFutureRosters.Controls.Count - 1 To 0 Step -1
+            If TypeOf pnlFutureRosters.Controls(k) Is NewRosterDatePicker Then pnlFutureRosters.Controls(k).Dispose()
+        Next
         pnlPreviousRosters.Controls.Clear()
         pnlFutureRosters.Controls.Clear()
 
@@ -159,6 +165,9 @@ Public Class frmNewLookRosterList
         If Not GarviDex.AllowFinalisingRosters OrElse FinalisedRosters Is Nothing OrElse FinalisedRosters.Count = 0 Then
             lblFinalisedRostersFuture.Visible = False
             lblFinalisedRostersPrevious.Visible = False
+        Else
+            lblFinalisedRostersFuture.Visible = True
+            lblFinalisedRostersPrevious.Visible = True
         End If
 
         If GlobalSettings.Roster.Publish = enmRosterPublishOptions.NO_PUBLISH Then
@@ -394,8 +403,9 @@ Public Class frmNewLookRosterList
 
 #Region " Publish Future Rosters "
     Private Sub btnPublish_Click(sender As Object, e As EventArgs) Handles btnPublish.Click
-        Dim p As New frmPublish
-        p.ShowDialog(Me)
+        Using p As New frmPublish
+            p.ShowDialog(Me)
+        End Using
     End Sub
 
 #End Region
