@@ -36,6 +36,9 @@ Public Class frmNewLookRotationList
 
         Me.SuspendLayout()
         ControlTools.ControlLayout.SuspendDrawing(Me)
+        For k As Integer = pnlFutureRosters.Controls.Count - 1 To 0 Step -1
+            pnlFutureRosters.Controls(k).Dispose()
+        Next
         pnlFutureRosters.Controls.Clear()
 
         rowTop = 0
