@@ -139,8 +139,8 @@ Public Class frmNewLookSettingsColours
 
             Dim iNdX As Integer = FindForName(SelectAreas(i))
             If iNdX <> -1 Then
-                uctCB(False) = True
                 nb.BackColor = Color.FromArgb(TempColours(iNdX).Colour)
+                uctCB(False) = True
             End If
 
             ' The panel positions its children itself, and a flow break puts each area on its own
@@ -184,7 +184,7 @@ Public Class frmNewLookSettingsColours
         a.BackColor = PastelIfChecked(clrPick.Color)
 
         Dim sTe As String = a.Name.Split("_")(1)
-        SetTempColour(sTe, a.BackColor)
+        SetTempColour(sTe, clrPick.Color)
     End Sub
 
     Private Function PastelIfChecked(ByVal b As Color) As Color
