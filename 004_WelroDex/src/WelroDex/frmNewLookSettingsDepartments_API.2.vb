@@ -371,7 +371,7 @@ Partial Class frmNewLookSettingsDepartments_API
         Me.btnLink.Size = New System.Drawing.Size(115, 33)
         Me.btnLink.Style = NewButton.NewButtonStyle.ADD
         Me.btnLink.TabIndex = 172
-        Me.btnLink.Text = "&LOGOUT"
+        Me.btnLink.Text = "&Link"
         Me.btnLink.UseVisualStyleBackColor = False
         Me.btnLink.VeryRound = False
         '
