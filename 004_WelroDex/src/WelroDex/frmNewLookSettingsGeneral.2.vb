@@ -133,7 +133,7 @@ Partial Public Class frmNewLookSettingsGeneral
         ElseIf sender Is nlRBFontPlus Then
             nlRB.Font = New Font(nlRBFontPlus.Font.FontFamily, nlRB.Font.Size + 1, FontStyle.Bold)
         ElseIf sender Is nlRBFontMinus Then
-            nlRB.Font = New Font(nlRBFontPlus.Font.FontFamily, nlRB.Font.Size - 1, FontStyle.Bold)
+            If nlRB.Font.Size - 1 > 0 Then nlRB.Font = New Font(nlRBFontPlus.Font.FontFamily, nlRB.Font.Size - 1, FontStyle.Bold)
         ElseIf sender Is nlRBDefault Then
             nlRB.Width = 115
             nlRB.Font = New Font(nlRBFontPlus.Font.FontFamily, 9.749999F, FontStyle.Bold)
