@@ -174,7 +174,7 @@ Partial Class frmNewLookSettingsPayLevels
         Me.nbtCreate.Size = New System.Drawing.Size(115, 33)
         Me.nbtCreate.Style = WelroDex.NewButton.NewButtonStyle.ADD
         Me.nbtCreate.TabIndex = 165
-        Me.nbtCreate.Text = "Edit"
+        Me.nbtCreate.Text = "Create"
         Me.nbtCreate.UseVisualStyleBackColor = False
         Me.nbtCreate.VeryRound = False
         '
