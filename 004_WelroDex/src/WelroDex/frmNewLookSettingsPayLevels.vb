@@ -44,8 +44,9 @@ Public Class frmNewLookSettingsPayLevels
         Dim nPayLevels As Object = lvwLevel.SelectedItems(0).Tag
 
         SaveInfo()
-        Dim mfrm As New frmNewLookLinkStaffPayLevels(mBatch, mPayGroup, nPayLevels)
-        mfrm.ShowDialog(Me)
+        Using mfrm As New frmNewLookLinkStaffPayLevels(mBatch, mPayGroup, nPayLevels)
+            mfrm.ShowDialog(Me)
+        End Using
     End Sub
 End Class
 End Namespace
