@@ -175,7 +175,7 @@ Partial Public Class frmImportAccruals
             If My.Application.CommandLineArgs.Count > 3 Then
                 sSiteName = My.Application.CommandLineArgs(3)
             ElseIf _garviDexSettings.CentralisedPayrollBureau AndAlso _garviDexSettings.ThisLocationIsPayrollBureau Then
-                sSiteName = _garviDexSettings.Sites(iSiteIndex).SiteName
+                If iSiteIndex <> -1 Then sSiteName = _garviDexSettings.Sites(iSiteIndex).SiteName
             Else
                 sSiteName = Cloud.Session.modSession.Username
             End If
