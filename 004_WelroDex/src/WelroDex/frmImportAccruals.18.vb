@@ -117,7 +117,7 @@ Partial Public Class frmImportAccruals
                 If employeeRet.FirstName IsNot Nothing Then
                     entData = New clStaff.Entry
                     entData.FirstName = employeeRet.FirstName.GetValue()
-                    entData.Surname = employeeRet.LastName.GetValue()
+                    entData.Surname = If(employeeRet.LastName IsNot Nothing, employeeRet.LastName.GetValue(), "")
 
                     ' Matching is restricted to staff at the current site, and -1 means no roster
                     ' match.
