@@ -220,9 +220,9 @@ Partial Public Class frmImportAccruals
             End If
 
             strSiteName = ""
-            ' When the program is started with arguments, the fourth argument is used as the site
-            ' name, so at least four arguments must be passed.
-            If My.Application.CommandLineArgs.Count = 0 Then
+            ' When the program is started with at least four arguments, the fourth is used as the
+            ' site name.
+            If My.Application.CommandLineArgs.Count <= 3 Then
                 If _garviDexSettings.CentralisedPayrollBureau AndAlso _garviDexSettings.ThisLocationIsPayrollBureau Then
                     If iSiteIndex <> -1 Then strSiteName = _garviDexSettings.Sites(iSiteIndex).SiteName
                 Else
