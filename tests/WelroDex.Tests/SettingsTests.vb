@@ -315,4 +315,38 @@ Public Class SettingsTests
         Assert.Equal(-1, MappingUtilsv2_0.modAPIMappingsv2_0.IndexOfEmployeeMap(m, "Ord", "South"))
     End Sub
 
+    ''' <summary>Job 24: an Ascender staff import row takes the code of the member it matches in the site's own staff list, not of the member at the same place in the shared list.</summary>
+    <Fact>
+    Public Sub AscenderImportRowTakesTheCodeOfTheMemberMatchedInTheSitesList()
+        Dim person = Function(code As String, payrollCode As String)
+                         Dim s As New Core.StaffListItem With {.ExternalPayrollCode = payrollCode}
+                         GetType(Core.StaffListItem).GetField("msCode", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(s, code)
+                         s.Sites.Add(Cafe)
+                         Return s
+                     End Function
+        Dim saved = _comodFiles.StaffAPI
+        ' The shared list holds Ann (E100) first; the cafe's own list holds Bob (E200) first.
+        _comodFiles.StaffAPI = New Core.StaffList
+        _comodFiles.StaffAPI.Items.Add(person("1", "E100"))
+        _comodFiles.StaffAPI.Items.Add(person("2", "E200"))
+        Dim cafeStaff As New Core.StaffList
+        cafeStaff.Items.Add(person("2", "E200"))
+        cafeStaff.Items.Add(person("1", "E100"))
+        Try
+            Using f As New frmImportMeridianStaff_API(False, New clGarviDexSettings With {.PayrollFormat = modEnums.enmPayrollFormat.ASCENDER}, New clGlobalSettings)
+                ' Ann's row as the Ascender file lists it: payroll code in column 2, the site in the tag.
+                Dim row = DirectCast(Member(f, "lvwStaff"), ListView).Items.Add("Lee")
+                For c = 1 To 12
+                    row.SubItems.Add(If(c = 2, "E100", ""))
+                Next
+                row.Tag = Cafe
+                row.Checked = True
+                Dim rows = DirectCast(Member(f, "BuildImportRows", Cafe, cafeStaff), List(Of String()))
+                Assert.Equal("1", rows.Single()(13))
+            End Using
+        Finally
+            _comodFiles.StaffAPI = saved
+        End Try
+    End Sub
+
 End Class
