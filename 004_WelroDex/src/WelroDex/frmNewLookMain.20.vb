@@ -387,9 +387,8 @@ Partial Public Class frmNewLookMain
                     gs = ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(GlobalSettings)
                 End If
 
-                ' The Attache form is chosen from the main payroll's format, whichever payroll was
-                ' picked.
-                If GarviDex.PayrollFormat = enmPayrollFormat.ATTACHE_SINGLE_FILE Then
+                ' The Attache form is chosen from the format of the payroll that was picked.
+                If ls.PayrollFormat = enmPayrollFormat.ATTACHE_SINGLE_FILE Then
                     Dim f As New frmAttache(isParallel, gs)
                     f.ShowDialog(Me)
                 Else
