@@ -105,7 +105,7 @@ Partial Public Class frmPayroll_API
                 ' If the report builds but has no sections, nothing is shown and no message
                 ' appears.
                 If lPrintData.Sections.Count > 0 Then
-                    Dim lTitle As String = StringTable.StringTable.GetMessageText(366526) & Format(Me.dtpEndingOn.Value.ToShortDateString, StringTable.StringTable.GetMessageText(131546))
+                    Dim lTitle As String = StringTable.StringTable.GetMessageText(366526) & Format(Me.dtpEndingOn.Value, StringTable.StringTable.GetMessageText(131546))
                     Dim lPrintForm As New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(310908), StringTable.StringTable.GetMessageText(310908), lTitle, lPrintData, New ObsaTo.Core.CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
                     lPrintForm.ShowDialog(Me)
                     Exit Sub
