@@ -164,7 +164,9 @@ Namespace RosterForms
 
         Private Sub ShowAlerts()
             _alertDetails = modAlert.Alert(True, Nothing, modEnums.enumRosterType.NORMAL_ROSTER, Nothing, Nothing, Nothing)
-            ShowDialogOwned(New frmAlerts(_alertDetails), Me)
+            Dim objAlert As New frmAlerts(_alertDetails)
+            ShowDialogOwned(objAlert, Me)
+            objAlert.Dispose()
         End Sub
 
         Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
