@@ -60,7 +60,6 @@ Partial Public Class frmOnboardingConfig
     End Sub
 
     Private Sub SelectAttachments(sender As Object, e As EventArgs) Handles btnAddAttachment.Click
-        Dim diag As New OpenFileDialog
         Dim filze As String() 'chosen files
         Dim fpath As String 'the chosen file path
         Dim fname As String 'an attached file
@@ -68,8 +67,11 @@ Partial Public Class frmOnboardingConfig
         Dim maxlen As Int32 = 40000000 '40 MB max
         Dim i As Integer
 
-        diag.Multiselect = True
-        If diag.ShowDialog <> DialogResult.OK Then Exit Sub
+        Using diag As New OpenFileDialog
+            diag.Multiselect = True
+            If diag.ShowDialog <> DialogResult.OK Then Exit Sub
+            filze = diag.FileNames
+        End Using
 
         flen = 0
         If IsNothing(_files) Then
@@ -82,7 +84,6 @@ Partial Public Class frmOnboardingConfig
             flen += My.Computer.FileSystem.GetFileInfo(fname).Length
         Next
 
-        filze = diag.FileNames
         i = 0
         Do While i < filze.Length
             fpath = filze(i)

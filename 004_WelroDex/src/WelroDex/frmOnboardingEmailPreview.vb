@@ -121,16 +121,17 @@ Public Class frmOnboardingEmailPreview
     End Sub
 
     Private Sub btnAddAttachment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddAttachment.Click
-        Dim x As New OpenFileDialog
-        x.Multiselect = True
-        If x.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
-        Dim Filenames() As String = x.FileNames
-        For Each fn As String In Filenames
-            ' The list is created on first add because the constructor may get Nothing.
-            If EmailAttachments Is Nothing Then EmailAttachments = New List(Of String)
-            If EmailAttachments.Contains(fn) Then Continue For
-            EmailAttachments.Add(fn)
-        Next
+        Using x As New OpenFileDialog
+            x.Multiselect = True
+            If x.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+            Dim Filenames() As String = x.FileNames
+            For Each fn As String In Filenames
+                ' The list is created on first add because the constructor may get Nothing.
+                If EmailAttachments Is Nothing Then EmailAttachments = New List(Of String)
+                If EmailAttachments.Contains(fn) Then Continue For
+                EmailAttachments.Add(fn)
+            Next
+        End Using
         LoadAttachments()
     End Sub
 
