@@ -103,8 +103,7 @@ Partial Public Class frmEndOfDay_API
 
         ' This read overwrites clockTimes. It runs after the location-name pass, and its result is
         ' merged into both weeks.
-        If _comodFiles.GarviDex.ReadClockTimesFromExternalLocation Then
-            modAPIClockTimev2_0.Read(Me, _comodFiles.GarviDex.ExternalClockFileUsername, mtTimesheetStartDate, mtTimesheetEndDate, Nothing, clockTimes, False, False)
+        If _comodFiles.GarviDex.ReadClockTimesFromExternalLocation AndAlso modAPIClockTimev2_0.Read(Me, _comodFiles.GarviDex.ExternalClockFileUsername, mtTimesheetStartDate, mtTimesheetEndDate, Nothing, clockTimes, False, False) Then
             Dim externalFirstWeek As clClockTimes = CType(ConvertClockTimesForPrinting(clockTimes, mtTimesheetStartDate, mtTimesheetStartDate.AddDays(6)), clClockTimes)
             _defaultClockTimes = CType(MergeClockTimes(App.RosterHelpers.CurrentStaff, _defaultClockTimes, externalFirstWeek), clClockTimes)
             If IsFortnightlyTimesheet(_comodFiles.GarviDex, mtTimesheetStartDate, mtTimesheetEndDate) Then
