@@ -316,9 +316,7 @@ Partial Public Class frmEndOfDay_API
                 End If
             Next
 
-            If sDepartments.Count > 0 Then
-                bUpdateDay = True
-            End If
+            bUpdateDay = sDepartments.Count > 0
         Else
             bUpdateDay = HasPendingDay()
         End If
