@@ -201,13 +201,13 @@ Partial Public Class frmEndOfDay_API_Faster
     End Sub
 
     ''' <summary>
-    ''' At least one department is required, because item 0 is read without a check. For {"Bar",
-    ''' "Kitchen"} the result is "Bar, Kitchen".
+    ''' An empty filter gives "". For {"Bar", "Kitchen"} the result is "Bar, Kitchen".
     ''' </summary>
     Private Function BuildDepartmentText() As String
 
         Dim Idx As Integer
 
+        If msDepartmentFilter.Count = 0 Then Return ""
         BuildDepartmentText = msDepartmentFilter.Item(0)
 
         For Idx = 1 To msDepartmentFilter.Count - 1
