@@ -74,7 +74,9 @@ Partial Public Class frmEndOfDay_API_Faster
         sSect.ApplyColumnStyle(1, enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.None)
 
         sPrintData.Sections.Add(sSect)
-        Call New DepartmentPrinting.PrintOptionsForm("", "", sPeriod, sPrintData, New CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False).ShowDialog(Me)
+        Using sPrintOptions As New DepartmentPrinting.PrintOptionsForm("", "", sPeriod, sPrintData, New CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
+            sPrintOptions.ShowDialog(Me)
+        End Using
     End Sub
 
     ''' <summary>
