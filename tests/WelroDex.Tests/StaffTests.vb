@@ -150,4 +150,18 @@ Public Class StaffTests
         End Using
     End Sub
 
+    ''' <summary>Staff import's delete list (frmImportDelete_API): a ticked employee at several sites, listed as MULTIPLE, is taken for a site whose staff list holds them.</summary>
+    <Fact>
+    Public Sub ImportDeleteTakesATickedEmployeeListedAtSeveralSites()
+        _comodFiles.GarviDex = New clGarviDexSettings
+        Dim ann As New Core.StaffListItem With {.FirstName = "Ann", .Surname = "Lee", .ExternalPayrollCode = "E100"}
+        Dim staff As New Core.StaffList
+        staff.Items.Add(ann)
+        Dim gone As New List(Of frmImportDelete_API.delInfo) From {New frmImportDelete_API.delInfo(-1, New Date(2025, 3, 3), "E100", "Lee", "Ann", "Casual", ann.Code)}
+        Using f As New frmImportDelete_API(gone, modEnums.enmPayrollFormat.TABS)
+            Dim rows = CType(Member(f, "DeleteIndex", Cafe, staff), List(Of String()))
+            Assert.Equal({"MULTIPLE", "E100", "Lee", "Ann", ann.Code}, rows.Select(Function(r) {r(0), r(1), r(2), r(3), r(5)}).Single)
+        End Using
+    End Sub
+
 End Class
