@@ -57,7 +57,7 @@ Partial Public Class frmMultiSiteTimeSheets
             End If
         Next
 
-        If Cnt >= 0 Then
+        If Cnt >= 0 AndAlso _comodFiles.Access.Sites(Cnt).Name = Sitename Then
             Return (_comodFiles.Access.Sites(Cnt))
         Else
             Return (Nothing)
@@ -142,9 +142,9 @@ Partial Public Class frmMultiSiteTimeSheets
                     Cnt += 1
                 Next
 
-                ' A ticked site that is the starting site but not the main site is read over the
-                ' current connection, without reconnecting.
-                NotApp = (ProperName <> OrigSiteName)
+                ' A ticked site that is the currently connected site but not the main site is read
+                ' over the current connection, without reconnecting.
+                NotApp = (ProperName <> App.RosterHelpers.DefaultSiteName)
 
                 ServerName = _comodFiles.AppCredentials.Server
                 UName = _comodFiles.AppCredentials.Username
@@ -226,9 +226,8 @@ Partial Public Class frmMultiSiteTimeSheets
         _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(ov)
         _comodSerialise.ReadDepartments(Nothing, False, False, True)
 
-        ' The user is set to the session username, which is not necessarily the one saved in
-        ' OrigUsername.
-        App.RosterHelpers.CurrentUsername = WelroDex.Cloud.Session.modSession.Username
+        ' The user is set back to the one saved in OrigUsername.
+        App.RosterHelpers.CurrentUsername = OrigUsername
         App.RosterHelpers.DefaultSiteName = OrigSiteName
 
         ' Public holidays are read again so they match the restored site rather than the last site
