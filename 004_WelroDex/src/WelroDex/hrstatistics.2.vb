@@ -148,8 +148,8 @@ Partial Public Class hrstatistics
                 Exit For
             End If
         Next
-        ' cnt stays -1 only when there are no sites.
-        If cnt < 0 Then
+        ' cnt stays -1 when there are no sites, and ends at the last site when none matches.
+        If cnt < 0 OrElse _comodFiles.Access.Sites(cnt).Name <> Sitename Then
             Return Nothing
         End If
         Return _comodFiles.Access.Sites(cnt)
