@@ -37,26 +37,27 @@ Partial Public Class clsSiteFiles
 					shift.Splits.Add(newsplit)
 				Next
 				shift.Splits.Sort(Function(x, y) x.StartTime.CompareTo(y.StartTime))
-				' This is copied inside the shift loop, so a day with no shifts keeps the new
-				' roster's default published flag and department info.
-				_ConvertV1RostertoV2.Days(CurDate).Published = v1Roster.Days(CurDate).Published
 				_ConvertV1RostertoV2.Days(CurDate).Shifts.Add(shift)
-
-				Dim v1SD As SolriNia.Core.APIDictionaryList(Of String, SolriNia.Core.DeptInfo) = v1Roster.Days(CurDate).DepartmentInfo
-				Dim v2SD As APIDictionaryList(Of String, ObsaTo.Core.Roster.DeptInfo) = _ConvertV1RostertoV2.Days(CurDate).DepartmentInfo
-
-				For i As Integer = 0 To v1SD.Count - 1
-					' Each v1 department key must already exist in the new day's DepartmentInfo.
-					Dim key = v1SD.Keys(i)
-
-					Dim sd = v1SD(key)
-					v2SD(key).Notes = v1SD(key).Notes
-					v2SD(key).OverrideActualSales = v1SD(key).OverrideActualSales
-					v2SD(key).ProjectedSales = v1SD(key).ProjectedSales
-				Next
-
-				_ConvertV1RostertoV2.Days(CurDate).DepartmentInfo = v2SD
 			Next
+
+			' This is copied once per day, after the shift loop, so a day with no shifts keeps its
+			' published flag and department info too.
+			_ConvertV1RostertoV2.Days(CurDate).Published = v1Roster.Days(CurDate).Published
+
+			Dim v1SD As SolriNia.Core.APIDictionaryList(Of String, SolriNia.Core.DeptInfo) = v1Roster.Days(CurDate).DepartmentInfo
+			Dim v2SD As APIDictionaryList(Of String, ObsaTo.Core.Roster.DeptInfo) = _ConvertV1RostertoV2.Days(CurDate).DepartmentInfo
+
+			For i As Integer = 0 To v1SD.Count - 1
+				' Each v1 department key must already exist in the new day's DepartmentInfo.
+				Dim key = v1SD.Keys(i)
+
+				Dim sd = v1SD(key)
+				v2SD(key).Notes = v1SD(key).Notes
+				v2SD(key).OverrideActualSales = v1SD(key).OverrideActualSales
+				v2SD(key).ProjectedSales = v1SD(key).ProjectedSales
+			Next
+
+			_ConvertV1RostertoV2.Days(CurDate).DepartmentInfo = v2SD
 		Next
 
 	End Function

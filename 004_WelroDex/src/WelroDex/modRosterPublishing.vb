@@ -111,23 +111,22 @@ Public Module modRosterPublishing
                     ' Splits are sorted by start time, so they are stored in time order whatever
                     ' order the source used.
                     WL_SHIFT.Splits.Sort(Function(x, y) x.StartTime.CompareTo(y.StartTime))
-                    NewRoster.Days(CurDate).Published = CloudRoster.Days(cR).Published
                     NewRoster.Days(CurDate).Shifts.Add(WL_SHIFT)
-
-                    'copy dept notes on per day basis
-                    newRawDeptNotes = CloudRoster.Days(cR).rawDeptNotes
-                    newDeptInfo = NewRoster.Days(CurDate).DepartmentInfo
-                    ' Department info and the Published flag are set only inside the row loop. A
-                    ' day with no rows keeps the defaults of the new Roster.
-                    For k = 0 To newRawDeptNotes.Count - 1
-                        Dim dept As String = newRawDeptNotes(k).Dept
-                        newDeptInfo(dept).Notes = newRawDeptNotes(k).Notes
-                        newDeptInfo(dept).OverrideActualSales = CloudRoster.Days(cR).OverrideActualSales(dept)
-                        newDeptInfo(dept).ProjectedSales = CloudRoster.Days(cR).ProjectedSales(dept)
-                    Next
-                    NewRoster.Days(CurDate).DepartmentInfo = newDeptInfo
-                    NewRoster.Days(CurDate).Published = CloudRoster.Days(cR).Published
                 Next
+
+                'copy dept notes on per day basis
+                newRawDeptNotes = CloudRoster.Days(cR).rawDeptNotes
+                newDeptInfo = NewRoster.Days(CurDate).DepartmentInfo
+                ' Department info and the Published flag are set once per day, after the row loop,
+                ' so a day with no rows keeps them too.
+                For k = 0 To newRawDeptNotes.Count - 1
+                    Dim dept As String = newRawDeptNotes(k).Dept
+                    newDeptInfo(dept).Notes = newRawDeptNotes(k).Notes
+                    newDeptInfo(dept).OverrideActualSales = CloudRoster.Days(cR).OverrideActualSales(dept)
+                    newDeptInfo(dept).ProjectedSales = CloudRoster.Days(cR).ProjectedSales(dept)
+                Next
+                NewRoster.Days(CurDate).DepartmentInfo = newDeptInfo
+                NewRoster.Days(CurDate).Published = CloudRoster.Days(cR).Published
             End If
         Next
 
@@ -177,20 +176,21 @@ Public Module modRosterPublishing
                         WL_SHIFT.Splits.Add(WL_SplitV2)
                     Next
                     WL_SHIFT.Splits.Sort(Function(x, y) x.StartTime.CompareTo(y.StartTime))
-                    NewRoster.Days(CurDate).Published = V1Roster.Days(CurDate).Published
                     NewRoster.Days(CurDate).Shifts.Add(WL_SHIFT)
-
-                    newDeptInfo1 = V1Roster.Days(CurDate).DepartmentInfo
-                    newDeptInfoV2 = NewRoster.Days(CurDate).DepartmentInfo
-                    For k = 0 To newDeptInfo1.Count - 1
-                        Dim dept As Object = newDeptInfo1.Keys(k)
-                        newDeptInfoV2(dept).Notes = newDeptInfo1(dept).Notes
-                        newDeptInfoV2(dept).OverrideActualSales = newDeptInfo1(dept).OverrideActualSales
-                        newDeptInfoV2(dept).ProjectedSales = newDeptInfo1(dept).ProjectedSales
-                    Next
-                    NewRoster.Days(CurDate).DepartmentInfo = newDeptInfoV2
-                    NewRoster.Days(CurDate).Published = V1Roster.Days(CurDate).Published
                 Next
+
+                ' Department info and the Published flag are set once per day, after the shift
+                ' loop, so a day with no shifts keeps them too.
+                newDeptInfo1 = V1Roster.Days(CurDate).DepartmentInfo
+                newDeptInfoV2 = NewRoster.Days(CurDate).DepartmentInfo
+                For k = 0 To newDeptInfo1.Count - 1
+                    Dim dept As Object = newDeptInfo1.Keys(k)
+                    newDeptInfoV2(dept).Notes = newDeptInfo1(dept).Notes
+                    newDeptInfoV2(dept).OverrideActualSales = newDeptInfo1(dept).OverrideActualSales
+                    newDeptInfoV2(dept).ProjectedSales = newDeptInfo1(dept).ProjectedSales
+                Next
+                NewRoster.Days(CurDate).DepartmentInfo = newDeptInfoV2
+                NewRoster.Days(CurDate).Published = V1Roster.Days(CurDate).Published
             End If
         Next
 
