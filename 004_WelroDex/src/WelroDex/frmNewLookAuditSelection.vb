@@ -188,7 +188,9 @@ Public Class frmNewLookAuditSelection
                             Next
                         End If
 
-                        Call New frmAuditLog(nNewAudit, "Original Timesheet - " & CDate(Me.nllvDates.SelectedItems(0).Tag).ToString("dd MMM yyyy")).ShowDialog(Me)
+                        Using frm As New frmAuditLog(nNewAudit, "Original Timesheet - " & CDate(Me.nllvDates.SelectedItems(0).Tag).ToString("dd MMM yyyy"))
+                            frm.ShowDialog(Me)
+                        End Using
                     End If
                     Return
 
@@ -204,7 +206,9 @@ Public Class frmNewLookAuditSelection
                         Next
                     End If
 
-                    Call New frmAuditLog(nStaffAudit, "List of Awards - " & Me.nllvDates.SelectedItems(0).Text).ShowDialog(Me)
+                    Using frm As New frmAuditLog(nStaffAudit, "List of Awards - " & Me.nllvDates.SelectedItems(0).Text)
+                        frm.ShowDialog(Me)
+                    End Using
                     Return
 
             End Select
