@@ -325,4 +325,36 @@ Public Class RosterTests
         Assert.Equal({540, 540, 1020}, merged.Days(0).Entries(0).ClockTimes.Select(Function(c) c.Time.MinutesSinceMidnight))
     End Sub
 
+    ''' <summary>The manual roster form, opened on an old-format roster, converts it (RosterV1toRosterV2) keeping the published flag and department notes of a day without shifts.</summary>
+    <Fact>
+    Public Sub ManualRosterKeepsThePublishedFlagAndNotesOfADayWithoutShifts()
+        Settings()
+        Dim v1 As New SolriNia.Core.Roster(Monday)
+        For d = 0 To 6
+            v1.Days(Monday.AddDays(d)).Published = (d = 2)
+        Next
+        v1.Days(Monday.AddDays(2)).DepartmentInfo("Shop").Notes = "Stocktake"
+        Using f As New frmManualRoster(v1)
+            Dim r = CType(Member(f, "ConvertedRoster"), Core.Roster)
+            Assert.True(r.Days(Monday.AddDays(2)).Published)
+            Assert.Equal("Stocktake", r.Days(Monday.AddDays(2)).DepartmentInfo("Shop").Notes)
+        End Using
+    End Sub
+
+    ''' <summary>A cloud roster converted by the manual roster form (RosterCloudToRosterV2) ends on the week's last day and keeps a published day without rows published.</summary>
+    <Fact>
+    Public Sub ManualRosterConvertsACloudWeekEndingOnItsSeventhDay()
+        Settings()
+        Dim cloud As New clRoster With {.RosterStartDate = Monday}
+        For d = 0 To 6
+            cloud.rawDays(d).Rows = New clRoster.clRows
+        Next
+        cloud.rawDays(2).Published = True
+        Using f As New frmManualRoster(New Core.Roster(Monday, Monday.AddDays(6)))
+            Dim r = f.RosterCloudToRosterV2(cloud)
+            Assert.Equal(Monday.AddDays(6), r.EndDate)
+            Assert.True(r.Days(Monday.AddDays(2)).Published)
+        End Using
+    End Sub
+
 End Class
