@@ -36,6 +36,7 @@ Partial Public Class frmJobsByRole
         Dim objSite As clAccess.Site
         Dim strSite As String
         Dim strDefaultSite As String
+        Dim strDefaultUser As String
         Dim strServer As String
         Dim strSiteUser As String
         Dim strInstallCode As String
@@ -49,9 +50,10 @@ Partial Public Class frmJobsByRole
 
         mblnNotMain = True
 
-        ' Captured before the loop because each site overwrites DefaultSiteName; it is put back
-        ' after the loop.
+        ' Captured before the loop because each site overwrites DefaultSiteName and
+        ' CurrentUsername; they are put back after the loop.
         strDefaultSite = App.RosterHelpers.DefaultSiteName
+        strDefaultUser = App.RosterHelpers.CurrentUsername
 
         strSite = ""
 
@@ -102,10 +104,9 @@ Partial Public Class frmJobsByRole
 
                 Next
 
-                ' Compared with the default site captured at the start, not the value the loop
-                ' changes. A ticked row that is the default site but not the main site takes
-                ' neither branch below.
-                blnOtherSite = (strSite <> strDefaultSite)
+                ' Compared with the site currently connected, which the loop changes. A ticked
+                ' row that is that site but not the main site takes neither branch below.
+                blnOtherSite = (strSite <> App.RosterHelpers.DefaultSiteName)
 
                 strServer = _comodFiles.AppCredentials.Server
                 strSiteUser = _comodFiles.AppCredentials.Username
@@ -257,7 +258,7 @@ Partial Public Class frmJobsByRole
 
         ' Restores the user and site before public holidays are read again and timesheets are
         ' processed.
-        App.RosterHelpers.CurrentUsername = Cloud.Session.modSession.Username
+        App.RosterHelpers.CurrentUsername = strDefaultUser
         App.RosterHelpers.DefaultSiteName = strDefaultSite
 
         _comodSerialise.ReadPubHols(Nothing, "", False, True, True, True, True)
