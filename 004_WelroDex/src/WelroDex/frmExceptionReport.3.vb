@@ -113,9 +113,9 @@ Partial Public Class frmExceptionReport
                     If clListSite.Name = strSiteName Then Exit For
                     intSiteIndex += 1
                 Next
-                ' If the ticked site is the original default site and not the main site, it is not
-                ' reconnected. Its data is read over whatever connection is open at that point.
-                blnOtherSite = (strSiteName <> strOldSiteName)
+                ' If the ticked site is the original default site and not the main site, it is
+                ' reconnected only when another site's connection is open at that point.
+                blnOtherSite = (strSiteName <> strOldSiteName) OrElse (App.RosterHelpers.DefaultSiteName <> strOldSiteName)
                 strServer = _comodFiles.AppCredentials.Server
                 strUsername = _comodFiles.AppCredentials.Username
                 strInstallCode = _comodFiles.AppCredentials.InstallCode
