@@ -39,7 +39,7 @@ Public Class frmError
             End If
 
             AppSettings.ControlHelpers.ReplaceControl(Label1, NewLabel1)
-            AppSettings.ControlHelpers.ReplaceControl(NewLabel2, NewLabel2)
+            AppSettings.ControlHelpers.ReplaceControl(Label8, NewLabel2)
             AppSettings.ControlHelpers.ReplaceControl(lblErr, nllblerr)
             AppSettings.ControlHelpers.ReplaceControl(btnDetails, nlbtnDetails)
             AppSettings.ControlHelpers.ReplaceControl(btnIgnore, nlbtnIgnore)
