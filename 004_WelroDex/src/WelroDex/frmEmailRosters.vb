@@ -18,8 +18,9 @@ Public Class frmEmailRosters
         ' Addresses are saved first so the roster screen uses the edited ones; any invalid address
         ' keeps it from opening.
         If Me.SaveEmailAddresses Then
-            Dim frm As New frmEmailRoster
-            frm.ShowDialog(Me)
+            Using frm As New frmEmailRoster
+                frm.ShowDialog(Me)
+            End Using
         End If
     End Sub
 
