@@ -153,8 +153,9 @@ Partial Public Class frmEndOfDay_API
 
                 If n <> -1 Then
                     ' The first filtered department the staff member belongs to becomes the
-                    ' default for the row and for new splits.
-                    If _comodFiles.GarviDex.EndOfDayByDepartment Then
+                    ' default for the row and for new splits. An empty filter (no filter) takes the
+                    ' staff member's default department below.
+                    If _comodFiles.GarviDex.EndOfDayByDepartment AndAlso msDepartmentFilter.Count > 0 Then
                         Dim bFoundDepartment As Boolean = False
                         For mh As Integer = 0 To msDepartmentFilter.Count - 1
                             If WelroDex.StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.IsInDepartment(shftStaff, WelroDex.Cloud.Session.modSession.Username, msDepartmentFilter(mh), _comodFiles.GarviDex) Then
@@ -166,8 +167,7 @@ Partial Public Class frmEndOfDay_API
                         Next
                         If Not bFoundDepartment Then
                             ' Reached when the staff member belongs to none of the filtered
-                            ' departments. msDepartmentFilter must hold at least one entry
-                            ' whenever EndOfDayByDepartment is on, or this index fails.
+                            ' departments.
                             _rosterStrips(r).SetDefaultDepartment(msDepartmentFilter(0))
                             _rosterStrips(r).SetDepartmentForNewSplits(msDepartmentFilter(0))
                         End If
