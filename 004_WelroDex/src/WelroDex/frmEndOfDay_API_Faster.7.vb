@@ -51,20 +51,21 @@ Partial Public Class frmEndOfDay_API_Faster
 
         ' The picker gets the date miDayIndexBase14 days before RosterDate, e.g. index 3 gives
         ' three days earlier.
-        Dim frmA As New frmTimePicker(CType(Me, Form), RosterDate.AddDays(-miDayIndexBase14), Global.App.RosterHelpers.CurrentStaff, miDayIndexBase14, staffcode, clrow)
-        With frmA
-            frmA.BringToFront()
-            ' Centred on this form, e.g. width 800 and picker 400 gives Left 200.
-            .Left = CInt((Me.Width - .Width) / 2)
-            .Top = CInt((Me.Height - .Height) / 2)
-            FocusControl(frmA)
-            ' A cancelled picker leaves the shift untouched.
-            If .ShowDialog() <> Windows.Forms.DialogResult.OK Then
-                Exit Sub
-            End If
+        Using frmA As New frmTimePicker(CType(Me, Form), RosterDate.AddDays(-miDayIndexBase14), Global.App.RosterHelpers.CurrentStaff, miDayIndexBase14, staffcode, clrow)
+            With frmA
+                frmA.BringToFront()
+                ' Centred on this form, e.g. width 800 and picker 400 gives Left 200.
+                .Left = CInt((Me.Width - .Width) / 2)
+                .Top = CInt((Me.Height - .Height) / 2)
+                FocusControl(frmA)
+                ' A cancelled picker leaves the shift untouched.
+                If .ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                    Exit Sub
+                End If
 
-            UpdateShiftObjFromForm(obj, .StaffCode, .StartTime1, .EndTime1, .NextDay1, .Department1, .Role1, .StartTime2, .EndTime2, .NextDay2, .Department2, .Role2, .StartTime3, .EndTime3, .NextDay3, .Department3, .Role3, .StartTime4, .EndTime4, .NextDay4, .Department4, .Role4, .StartTime5, .EndTime5, .NextDay5, .Department5, .Role5)
-        End With
+                UpdateShiftObjFromForm(obj, .StaffCode, .StartTime1, .EndTime1, .NextDay1, .Department1, .Role1, .StartTime2, .EndTime2, .NextDay2, .Department2, .Role2, .StartTime3, .EndTime3, .NextDay3, .Department3, .Role3, .StartTime4, .EndTime4, .NextDay4, .Department4, .Role4, .StartTime5, .EndTime5, .NextDay5, .Department5, .Role5)
+            End With
+        End Using
     End Sub
 
     Private Sub UpdateShiftObjFromForm(ByVal shift As ObsaTo.Core.Timesheet.Shift, ByVal staffCode As String, _
@@ -122,9 +123,9 @@ Partial Public Class frmEndOfDay_API_Faster
             ' counts as empty and is skipped.
             If tStart.Hour = tEnd.Hour AndAlso tStart.Minute = tEnd.Minute Then Continue For
 
-            ' Existing splits are cleared only when split 1 is non-empty. If split 1 is blank, the
-            ' remaining splits are appended to the shift's current ones.
-            If i = 0 Then
+            ' Existing splits are cleared before the first non-empty split is added, so the
+            ' non-empty splits replace the shift's current ones.
+            If Not bSplitAdded Then
                 shift.Splits.Clear()
             End If
 
@@ -219,6 +220,7 @@ Partial Public Class frmEndOfDay_API_Faster
                 If empAccrual.AccrualValues(iAccrualIDIndex) < 0 Then
                     lblAccruals.Text &= empAccrual.AccrualNames(iAccrualIDIndex) & " is " & Format(empAccrual.AccrualValues(iAccrualIDIndex), CStr(LookupById(4932)))
                 End If
+                Exit For
             Next
         Next
 
