@@ -69,8 +69,8 @@ Partial Public Class frmEndOfDay_API_Faster
 
             'get the dollar amount from the first row
             lrSales = 0
-            ' An empty first-row cell is saved as zero sales.
-            If Not grdSales.Rows(0).Cells(liSalesColumnIndex).Value.ToString = "" Then
+            ' An empty or non-numeric first-row cell is saved as zero sales.
+            If IsNumeric(grdSales.Rows(0).Cells(liSalesColumnIndex).Value) Then
                 lrSales = CSng(grdSales.Rows(0).Cells(liSalesColumnIndex).Value)
             End If
 
