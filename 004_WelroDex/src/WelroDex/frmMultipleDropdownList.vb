@@ -41,8 +41,8 @@ Public Class frmMultipleDropdownList
     End Sub
 
     Private Sub frmMultipleDropdownList_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        ' Load has already selected a site, which selects "**ALL**" and makes chkOption visible,
-        ' so this line must run later to apply showPrint.
+        ' Load has already selected a site, which selects "**ALL**" and sets chkOption visibility
+        ' from showPrint; this line applies showPrint again.
         Me.chkOption.Visible = showPrint
         ' The form is shifted off-screen while it is skinned and fitted, then shifted back. Keep
         ' both offsets equal or the dialog ends up misplaced.
@@ -186,7 +186,7 @@ Public Class frmMultipleDropdownList
             Me.chkOption.Checked = False
             Me.chkOption.Visible = False
         Else
-            Me.chkOption.Visible = True
+            Me.chkOption.Visible = showPrint
         End If
     End Sub
 
