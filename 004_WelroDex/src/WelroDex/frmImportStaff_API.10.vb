@@ -32,6 +32,7 @@ Namespace WelroDex
 
                     frmC = New frmPromptCred(GarvidexSettings.PayrollFormat)
                     frmC.ShowDialog(Me)
+                    frmC.Dispose()
 
                     If Not frmC.retCancelled Then
                         userId = frmC.retUserID

@@ -70,6 +70,7 @@ Partial Public Class frmImportStaff_API
         If MYOB.PromptCred Then
             frmCred = New frmPromptCred(GarvidexSettings.PayrollFormat)
             frmCred.ShowDialog(Me)
+            frmCred.Dispose()
             If frmCred.retCancelled Then
                 Exit Sub
             End If

@@ -67,6 +67,7 @@ Partial Public Class frmImportStaff_API
             If .PromptCred Then
                 frmPrompt = New frmPromptCred(GarvidexSettings.PayrollFormat)
                 ShowFormDialog(frmPrompt, Me)
+                frmPrompt.Dispose()
 
                 If frmPrompt.retCancelled = True Then
                     Exit Sub

@@ -45,6 +45,7 @@ Namespace WelroDex
             If Mappings.PromptCred Then
                 frmU = New frmPromptCred(GarvidexSettings.PayrollFormat)
                 frmU.ShowDialog(Me)
+                frmU.Dispose()
                 If frmU.retCancelled Then
                     ApplyAccessRights()
                     Exit Sub
