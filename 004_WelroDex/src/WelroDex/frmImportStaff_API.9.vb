@@ -188,9 +188,9 @@ Namespace WelroDex
 
                     tmpEmail2 = tmpStaffItem.Email
                     If tmpEmail2 = "" Then
-                        tmpEmail2 = EmpDetails.Values(tmpStaffRow).PaySlipEmail.ToString
+                        tmpEmail2 = CStr(EmpDetails.Values(tmpStaffRow).PaySlipEmail)
                         If tmpEmail2 = "" AndAlso EmpDetails.Keys(tmpStaffRow).Addresses IsNot Nothing AndAlso EmpDetails.Keys(tmpStaffRow).Addresses.Count > 0 Then
-                            tmpEmail2 = EmpDetails.Keys(tmpStaffRow).Addresses(0).Email.ToString
+                            tmpEmail2 = CStr(EmpDetails.Keys(tmpStaffRow).Addresses(0).Email)
                         End If
                     End If
 
