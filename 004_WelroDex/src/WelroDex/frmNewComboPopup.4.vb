@@ -211,7 +211,7 @@ Namespace WelroDex
         ApplyFilter()
         If _checkedIndex >= 0 Then
 
-          ScrollToControl(_checkedIndex)
+          ScrollToControl(SortedControlList.FindIndex(Function(x) x.Text = mParentCombo.GetItemText(mParentCombo.Items(_checkedIndex))))
 
         End If
         Me.Cursor = Cursors.Default
