@@ -349,4 +349,13 @@ Public Class SettingsTests
         End Try
     End Sub
 
+    ''' <summary>Job 24: the staff import (MYOB Advanced) stores a mobile in international form with its inner zeros, 0410 203 040 as 61410203040.</summary>
+    <Fact>
+    Public Sub StaffImportKeepsTheInnerZerosOfAMobile()
+        Dim contact As New MYOB_Advanced._comodMYOB_Advanced_API.MainContact With {.Phone1 = New MYOB_Advanced._comodMYOB_Advanced_API.StringValue With {.value = "0410 203 040"}}
+        Using f As New frmImportStaff_API
+            Assert.Equal("61410203040", Member(f, "BuildContactPhone", contact))
+        End Using
+    End Sub
+
 End Class
