@@ -123,7 +123,7 @@ Partial Public Class frmMultiSiteTimeSheets
             grdPrint.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Top = 50
             grdPrint.PrintParameters.PrintDocument.DefaultPageSettings.Landscape = True
 
-            grdPrint.PrintGrid("Timesheet report", PrintGridFlags.FitToPage Or PrintGridFlags.ShowPrintDialog, strHeader, strFooter)
+            grdPrint.PrintGrid("Timesheet report", PrintGridFlags.FitToPage, strHeader, strFooter)
             grdPrint.Cols(grdPrint.Cols.Count - 1).Visible = True
         End If
 
