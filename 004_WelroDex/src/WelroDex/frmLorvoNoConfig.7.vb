@@ -117,9 +117,8 @@ FilterBySite:
                             For matchIdx As Integer = 0 To vAWOStaffRows.Count - 1
                                 Dim AWOFirstName As String = UCase(vAWOStaffRows(matchIdx)(StaffDTNames.FirstName).ToString())
                                 ' First names match case-insensitively if either contains the
-                                ' other, e.g. "JO" and "JOHN". An empty salon first name is
-                                ' contained in every string, so it always matches.
-                                If WOFirstName.ToUpper().Contains(AWOFirstName) OrElse AWOFirstName.Contains(UCase(WOFirstName)) Then
+                                ' other, e.g. "JO" and "JOHN". An empty first name matches none.
+                                If WOFirstName <> "" AndAlso AWOFirstName <> "" AndAlso (WOFirstName.ToUpper().Contains(AWOFirstName) OrElse AWOFirstName.Contains(UCase(WOFirstName))) Then
                                     wkF1Rows.Add(vAWOStaffRows(matchIdx))
                                 End If
                             Next
