@@ -106,4 +106,19 @@ Public Class LeaveTests
         Assert.False(WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.IsPubHol(Hols(Monday, 0, 24), New Core.PubHols, Monday.AddDays(1)))
     End Sub
 
+    ''' <summary>Job 34: leave dated the day before the calendar's first day has no column; the days after it are still counted.</summary>
+    <Fact>
+    Public Sub LeaveCalendarCountsPastLeaveDatedTheDayBeforeItsStart()
+        _comodMain.gLeaveDates = New clsLeaveDates
+        _comodMain.gLeaveDates.addLeaveDate(LeaveDay("7", Monday.AddDays(-1), "9-17 Annual"))
+        _comodMain.gLeaveDates.addLeaveDate(LeaveDay("8", Monday.AddDays(2), "9-17 Annual"))
+        GetType(clStaff).Assembly.GetType("App.RosterHelpers").GetField("CurrentStaff").SetValue(Nothing, New clStaff)
+        Dim frm = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(frmLeave)), frmLeave)
+        GC.SuppressFinalize(frm)
+        frm._calMain = New uctCalendar With {._StartDate = Monday}
+        GetType(frmLeave).GetProperty("chkIncludeUnavailability", All).SetValue(frm, New Windows.Forms.CheckBox)
+        Member(frm, "BuildDayLeaveLists")
+        Assert.Equal({0, 0, 1, 0}, CType(Member(frm, "DayLeaveCounts"), Integer()).Take(4))
+    End Sub
+
 End Class
