@@ -214,9 +214,8 @@ Partial Public Class frmEndOfDay_API
         End If
 
         If _comodFiles.GarviDex.EndOfDayByDepartment = True Then
-            ' An empty msDepartmentFilter gives an empty department list in this title. Unlike
-            ' the other branch, it counts the day from the timesheet start rather than BaseDate.
-            Me.Text = pLangStrings.ProcessShifts & " for " & DepartmentListText() & " : " & Format(Me.mtTimesheetStartDate.AddDays(Me._currentDayIndex), ALMOST_LONG_DATE_FORMAT)
+            ' An empty msDepartmentFilter gives an empty department list in this title.
+            Me.Text = pLangStrings.ProcessShifts & " for " & DepartmentListText() & " : " & Format(Me._selectedDate, ALMOST_LONG_DATE_FORMAT)
         Else
             Me.Text = pLangStrings.ProcessShifts & " for " & Format(Me.BaseDate.AddDays(Me._currentDayIndex), ALMOST_LONG_DATE_FORMAT)
         End If
