@@ -56,7 +56,8 @@ Partial Public Class frmEndOfDay_API_Faster
             Dim staffIndex As Integer = App.RosterHelpers.CurrentStaff.IndexOf(sStaffCode, False)
             If staffIndex <> -1 Then
                 le = App.RosterHelpers.CurrentStaff(staffIndex)
-                If _comodFiles.GarviDex.EndOfDayByDepartment Then
+                ' An empty filter (no filter) takes the staff member's default department below.
+                If _comodFiles.GarviDex.EndOfDayByDepartment AndAlso msDepartmentFilter.Count > 0 Then
                     Dim bFound As Boolean = False
                     ' The first filter department that the staff member belongs to wins, in filter
                     ' order.
@@ -69,8 +70,6 @@ Partial Public Class frmEndOfDay_API_Faster
                         End If
                     Next i
 
-                    ' This fallback reads msDepartmentFilter(0), so by-department mode requires at
-                    ' least one selected department.
                     If Not bFound Then
                         'Shouldn't get here, as we hide the whole row for all staff not in any of the selected departments.
                         _rosterStrips(miLine).SetDefaultDepartment(msDepartmentFilter(0))
