@@ -34,7 +34,7 @@ Partial Public Class frmEndOfDay_API_Faster
         Dim lStaffList As List(Of String)
 
 
-        lsStaffCode = CStr(lStrip.Tag)
+        lsStaffCode = CStr(ClockLabels(index).Tag)
         ndx = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(_comodFiles.StaffAPI, lsStaffCode, True)
 
         ' If the staff code is not in the staff list, a blank StaffListItem is used instead of
