@@ -239,7 +239,7 @@ AddLotto:
 
         ' A reload is only offered while the first cell is still blank, meaning no sales are shown
         ' yet.
-        If grdSales.Rows(0).Cells(0).Value.ToString().Trim() <> "" Then GoTo HookEvents
+        If Convert.ToString(grdSales.Rows(0).Cells(0).Value).Trim() <> "" Then GoTo HookEvents
 
         sPosName = CStr(GetObjectByIndex(188930))
 
