@@ -215,9 +215,11 @@ Partial Public Class frmNewLookMain
                 If GarviDex.SeparatePubHolsByArea = False Then
                     Dim f As New frmNewLookSettingsPublicHolidays("")
                     f.ShowDialog(Me)
+                    f.Dispose()
                 Else
                     Dim f As New frmNewLookPubHolsArea
                     f.ShowDialog(Me)
+                    f.Dispose()
                 End If
 
             Case "MenuSettingsStoreMapping"

@@ -156,6 +156,7 @@ Partial Public Class frmNewLookMain
             Case StringTable.StringTable.GetMessageText(882664)
                 Dim fHolidays As New frmNewLookSettingsPublicHolidays("")
                 fHolidays.ShowDialog(Me)
+                fHolidays.Dispose()
 
             Case CStr(GetResourceByIndex(882524))
                 Dim fQualifications As New frmNewLookSettingsQualifications_API

@@ -144,9 +144,13 @@ Partial Public Class frmNewLookMain
             If App.RosterHelpers.ShouldRefreshPubHols(pubHolMsg) Then
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, pubHolMsg & StringTable.GetMessageText(880392), MsgBoxStyle.YesNo, StringTable.GetMessageText(876862)) = DialogResult.Yes Then
                     If _comodFiles.GarviDex.SeparatePubHolsByArea = True Then
-                        Call New frmNewLookPubHolsArea().ShowDialog(Me)
+                        Using f As New frmNewLookPubHolsArea()
+                            f.ShowDialog(Me)
+                        End Using
                     Else
-                        Call New frmNewLookSettingsPublicHolidays("").ShowDialog(Me)
+                        Using f As New frmNewLookSettingsPublicHolidays("")
+                            f.ShowDialog(Me)
+                        End Using
                     End If
                 End If
             End If
