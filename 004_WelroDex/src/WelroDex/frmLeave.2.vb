@@ -180,8 +180,8 @@ Partial Public Class frmLeave
          End If
 
          If GetRestrictDepartments(_comodFiles.Access) Then
-            ' Departments are checked only when restriction is on and the staff index is above 0.
-            If GetStaffIndex(App.RosterHelpers.CurrentStaff, CostCentre, True) > 0 Then
+            ' Departments are checked only when restriction is on and the staff member is found.
+            If GetStaffIndex(App.RosterHelpers.CurrentStaff, CostCentre, True) >= 0 Then
                oDepartments = RosterRules2.StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, CostCentre)
                CanAccess = False
 
