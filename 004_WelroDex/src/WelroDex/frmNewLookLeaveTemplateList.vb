@@ -79,11 +79,7 @@ Public Class frmNewLookLeaveTemplateList
         Me.SuspendLayout()
         ControlTools.ControlLayout.BeginUpdate(Me)
         For j = pnlFutureRosters.Controls.Count - 1 To 0 Step -1
-            If TypeOf pnlFutureRosters.Controls(j) Is NewRosterDatePicker Then
-                Dim oldRow = pnlFutureRosters.Controls(j)
-                RemoveHandler oldRow.Click, AddressOf GoToWeek
-                oldRow.Dispose()
-            End If
+            If TypeOf pnlFutureRosters.Controls(j) Is NewRosterDatePicker Then pnlFutureRosters.Controls(j).Dispose()
         Next
         pnlFutureRosters.Controls.Clear()
 
