@@ -142,9 +142,9 @@ Public Class frmNewLookSettingsRoles
             _MainSettings = ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(GlobalSettings)
         End If
 
-        With New frmNewLookImportDepartmentsAndRoles(False, mblnImportParallel, objGarviDexSettings, _MainSettings.MYOB)
-            If .ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
-        End With
+        Using frmImport As New frmNewLookImportDepartmentsAndRoles(False, mblnImportParallel, objGarviDexSettings, _MainSettings.MYOB)
+            If frmImport.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+        End Using
 
         ' After a successful import, site settings and roles are reloaded; a cancelled import
         ' leaves the screen untouched.
