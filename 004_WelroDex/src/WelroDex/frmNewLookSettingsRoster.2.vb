@@ -87,6 +87,7 @@ Partial Public Class frmNewLookSettingsRoster
             RunSportalSqlCommand(strPubfieldvalueinserts)
 
         Catch ex As Exception
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
 
     End Sub
