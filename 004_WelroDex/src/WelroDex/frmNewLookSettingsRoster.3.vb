@@ -84,7 +84,11 @@ Partial Public Class frmNewLookSettingsRoster
 
             ' A department with no matching location row keeps blank Use and Email values in the
             ' grid.
-            drDepartment = dtLocations.Select(CStr(ResolveResourceText(800674)) & Utils.Squote(l_strDepts))
+            If dtLocations IsNot Nothing Then
+                drDepartment = dtLocations.Select(CStr(ResolveResourceText(800674)) & Utils.Squote(l_strDepts))
+            Else
+                drDepartment = New DataRow() {}
+            End If
 
             If drDepartment.Length > 0 Then
                 dr("Use") = Utils.DBValue(drDepartment(0)("SendOrgSchTo"))
