@@ -984,6 +984,7 @@ Partial Public Class frmNewLookStaffEdit_API
 
         If Not canBook Then
             tabNames.Remove(StringTable.StringTable.GetMessageText(78944))
+            CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel).SetItems(tabNames)
         End If
     End Sub
 End Class
