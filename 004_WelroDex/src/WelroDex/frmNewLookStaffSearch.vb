@@ -114,6 +114,9 @@ Public Class frmNewLookStaffSearch
             sql &= ")"
         End If
 
+        ' With no name field selected, nothing is searched, so no rows match.
+        If Not (nlchkSurname.Checked OrElse nlchkFirstname.Checked OrElse chkDisplayName.Checked) Then sql &= "1=0"
+
         sql &= ")"
 
         If Not chkTerminated.Checked Then sql &= " AND Termdate IS NULL"
