@@ -147,7 +147,7 @@ Public Class frmNewLookTimesheetList
 
         ' -- Loop through the timesheet dates building the list.
         LoopMax = (If(TimesheetDates.Count < 75, TimesheetDates.Count, 75)) - 1
-        ' SortedList keys are in ascending date order, and at most 75 rows are built.
+        ' SortedList keys are in descending date order (ReverseSortedList), so the newest 75 rows are built.
         For I = 0 To LoopMax
             Dim d As Date = TimesheetDates.Keys(I)
             Rdp = New NewRosterDatePicker
@@ -178,7 +178,7 @@ Public Class frmNewLookTimesheetList
         Next I
 
         ' -- Calculate the total height of the previous rosters list.
-        TotalHeightOfPreviousRosters = pnlPreviousMainHeading.Height + pnlPreviousItemHeading.Height + (TimesheetDates.Count * Rdp.Height) + 4
+        TotalHeightOfPreviousRosters = pnlPreviousMainHeading.Height + pnlPreviousItemHeading.Height + ((LoopMax + 1) * Rdp.Height) + 4
 
 
         If TimesheetDates.Count = 0 Then
@@ -195,7 +195,9 @@ Public Class frmNewLookTimesheetList
             Call ScaleRosterBoxes()
         End If
 
-        pnlPreviousRosters.BackColor = System.Drawing.Color.Red
+        If ENABLE_REBRAND Then
+            pnlPreviousRosters.BackColor = NewLook.Colours.modNewLookColours.REBRAND_BG
+        End If
 
         ' -- Repaint form now that all control changes have been made.
         Call ControlTools.ControlLayout.ResumeDrawing(Me)
@@ -318,7 +320,7 @@ Public Class frmNewLookTimesheetList
             End If
         Next I
         ' The last entry after this sort is the timesheet that gets un-submitted.
-        sl.Sort()
+        sl.Sort(Function(a, b) CDate(a).CompareTo(CDate(b)))
         If sl.Count = 0 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
