@@ -208,7 +208,7 @@ Partial Public Class frmNewLookTimesheet_API
                 ' The pay group in force today decides whether holidays are checked, not the group
                 ' at StartDate.
                 If Not PayGroupHasNoPublicHolidays(GetGroupAtDate(_comodFiles.Groups, Now)) Then
-                    For dayIndex = 0 To 13
+                    For dayIndex = 0 To If(LoadFortnightlyTimesheet(_comodFiles.GarviDex, StartDate, EndDate), 13, 6)
                         dayDate = StartDate.AddDays(dayIndex)
                         If Not _comodMain.CheckIfPubHolsMatchTimesheet(dayDate, _timesheet.Days(dayDate).PHParts) Then
                             unmatchedHolidays.Add(dayDate)
