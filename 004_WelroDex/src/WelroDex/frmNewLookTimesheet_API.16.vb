@@ -173,9 +173,10 @@ Partial Public Class frmNewLookTimesheet_API
     End Sub
 
     Private Sub OnOpenTravelLogBook(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim travelForm As New frmNewLookEditTravelLogBook()
-        LoadTravelLogBook(travelForm, _timesheet.StartDate, _timesheet.EndDate, _comodFiles.StaffAPI)
-        travelForm.ShowDialog(Me)
+        Using travelForm As New frmNewLookEditTravelLogBook()
+            LoadTravelLogBook(travelForm, _timesheet.StartDate, _timesheet.EndDate, _comodFiles.StaffAPI)
+            travelForm.ShowDialog(Me)
+        End Using
     End Sub
 
 #End Region
