@@ -121,7 +121,7 @@ Partial Public Class frmNewLookTimesheet_API
         End If
 
         Dim dayConfirmed As Boolean = False
-        For dayIndex As Integer = 0 To If(LoadFortnightlyTimesheet(_comodFiles.GarviDex, Me.StartDate, Me.EndDate), 13, 7)
+        For dayIndex As Integer = 0 To If(LoadFortnightlyTimesheet(_comodFiles.GarviDex, Me.StartDate, Me.EndDate), 13, 6)
             If TimesheetUtilsv2_0.modAPITimesheetv2_0.DayIsConfirmed(_timesheet, dayIndex) Then
                 dayConfirmed = True
                 Exit For
@@ -176,7 +176,7 @@ Partial Public Class frmNewLookTimesheet_API
                 ' after StartDate and falls in the current year or later. Otherwise the user is
                 ' asked, unless some day already has holiday parts.
                 If GetPublicHolidayCount(_comodFiles.PubHols) > 0 AndAlso CompareDates(ParseStringToDate(_comodFiles.PubHols(0).DateValue.ToShortDateString()), ParseStringToDate(Me.StartDate.ToShortDateString())) >= 0 AndAlso _comodFiles.PubHols(0).DateValue.Year >= GetCurrentDateTime().Date.Year Then
-                    For dayOffset As Integer = 0 To 13
+                    For dayOffset As Integer = 0 To If(LoadFortnightlyTimesheet(_comodFiles.GarviDex, Me.StartDate, Me.EndDate), 13, 6)
                         Dim holidayDate As Date = Me.StartDate.AddDays(dayOffset)
                         CType(GetDayAtDate(_timesheet.Days, holidayDate), ObsaTo.Core.Timesheet.Day).PHParts = _comodMain.GetPHPartsForDay(holidayDate, _comodFiles.PubHols, _comodFiles.LocHols, True, Nothing)
                     Next
@@ -192,22 +192,23 @@ Partial Public Class frmNewLookTimesheet_API
                     If Not hasPHParts Then
                         Using waiting As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
                             waiting.ClearImage()
-                            Dim pubHolsForm As New frmNewLookPubHolsManual(Me.StartDate, _timesheet)
-                            ShowDialogWithOwner(pubHolsForm, Me)
-                            ' Cancelling the holiday prompt aborts the open.
-                            If pubHolsForm.retCancelled Then
-                                Return False
-                            End If
-                            waiting.ShowWaitingImage()
-                            Dim pubHols As Boolean() = pubHolsForm.retPubHols
-                            ' Ticking any holiday turns on adjustments for the days opened below.
-                            For holIndex As Integer = 0 To pubHols.Count() - 1
-                                If pubHols(holIndex) Then
-                                    _includeAdjustments = True
-                                    Exit For
+                            Using pubHolsForm As New frmNewLookPubHolsManual(Me.StartDate, _timesheet)
+                                ShowDialogWithOwner(pubHolsForm, Me)
+                                ' Cancelling the holiday prompt aborts the open.
+                                If pubHolsForm.retCancelled Then
+                                    Return False
                                 End If
-                            Next
-                            BuildPublicHolidayParts(Me.StartDate, pubHols)
+                                waiting.ShowWaitingImage()
+                                Dim pubHols As Boolean() = pubHolsForm.retPubHols
+                                ' Ticking any holiday turns on adjustments for the days opened below.
+                                For holIndex As Integer = 0 To pubHols.Count() - 1
+                                    If pubHols(holIndex) Then
+                                        _includeAdjustments = True
+                                        Exit For
+                                    End If
+                                Next
+                                BuildPublicHolidayParts(Me.StartDate, pubHols)
+                            End Using
                         End Using
                     End If
                 End If
