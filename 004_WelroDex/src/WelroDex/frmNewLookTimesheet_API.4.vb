@@ -122,7 +122,7 @@ Partial Public Class frmNewLookTimesheet_API
         End If
 
         ' Asks before opening a day whose start is still later than the current time.
-        If (Now() < CDate(Format(Me.StartDate, "d/M/yyyy")).AddDays(intOption)) Then
+        If (Now() < Me.StartDate.Date.AddDays(intOption)) Then
             If Cloud.Session.modSession.Username <> CStr(LookupByIndex(982568)) OrElse Cloud.Session.modSession.Username = StringTable.StringTable.GetMessageText(982588) Then
                 If MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(LookupByIndex(982608)), MsgBoxStyle.OkCancel, Nothing) = DialogResult.Cancel Then
                     blnAllowNavigationAway = True
@@ -134,10 +134,9 @@ Partial Public Class frmNewLookTimesheet_API
         If Me._timesheetSource.Changed Then
             Dim blnAllowNavigation As DialogResult = WelroDex.MessageBox.modMessageBox.Show(Me, "Warning: By proceeding, you will lose any timesheet changes made on this screen." & vbNewLine & "Are you sure you want to do this?", "Proceed?", System.Windows.Forms.MessageBoxButtons.YesNoCancel)
 
-            ' Cancel discards the autosaved timesheet and stays, Yes confirms the current day
-            ' first, No opens the new day without saving.
+            ' Cancel stays, Yes confirms the current day first, No discards the autosaved
+            ' timesheet and opens the new day without saving.
             If blnAllowNavigation = DialogResult.Cancel Then
-                _comodMain.DeleteAutoSaveTimesheet()
                 blnAllowNavigationAway = True
                 Exit Sub
             ElseIf blnAllowNavigation = DialogResult.Yes Then
@@ -151,6 +150,8 @@ Partial Public Class frmNewLookTimesheet_API
                 If blnCannotEditDay Then
                     ApplyRowAction(Me.scrDays, currentDay, ClientControls.ButtonListPanel.ButtonRole.Confirmed)
                 End If
+            ElseIf blnAllowNavigation = DialogResult.No Then
+                _comodMain.DeleteAutoSaveTimesheet()
             End If
         End If
 
