@@ -84,21 +84,21 @@ Partial Public Class frmNewLookTimesheet_API
             Return True
 
         Else
-            If Me._timesheetSource.Changed Then
+            If Me._timesheetSource IsNot Nothing AndAlso Me._timesheetSource.Changed Then
                 Dim ans As DialogResult
                 ans = modMessageBox.Show(Me, "Data has been, entered on the screen" & vbCrLf & _
                            "Do you want to keep the data?", "Warning", _
                            MessageBoxButtons.YesNoCancel)
                 Select Case ans
                     Case System.Windows.Forms.DialogResult.Cancel
-                        ' Cancel deletes the auto-saved copy and returns False, so the day grid is
+                        ' Cancel keeps the auto-saved copy and returns False, so the day grid is
                         ' not reloaded.
-                        DeleteAutoSaveTimesheet()
                         Return False
 
-                    ' No falls through to the reload below, so the unsaved entries on screen are
-                    ' dropped.
+                    ' No drops the auto-saved copy and falls through to the reload below, so the
+                    ' unsaved entries on screen are dropped.
                     Case System.Windows.Forms.DialogResult.No
+                        DeleteAutoSaveTimesheet()
                     Case System.Windows.Forms.DialogResult.Yes
                         Using New AppSettings.ControlHelpers.WaitingOverlay(Me)
                             ' A copy is only made when the selected day is not yet confirmed, and
