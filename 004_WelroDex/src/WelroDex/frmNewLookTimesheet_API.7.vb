@@ -418,6 +418,10 @@ Partial Public Class frmNewLookTimesheet_API
 
                         pnlCalc.Visible = False
 
+                        NotifyParentForm(True, False)
+
+                        RefreshDepartments(False, False)
+
                         Exit Sub
 
                     End If
