@@ -308,9 +308,9 @@ Partial Public Class frmNewLookTimesheet_API_Faster
                 'days whose public holiday parts don't match
                 daysToCheck = New List(Of Date)
                 ' Holidays are looked up in the groups for the current date, not _startDate. The
-                ' check always covers 14 days from _startDate.
+                ' check covers every day of the timesheet from _startDate.
                 If Not HasNoPublicHolidays(GetGroupsAt(_comodFiles.Groups, GetCurrentDateTime())) Then
-                    For dayIdx = 0 To 13
+                    For dayIdx = 0 To If(_comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, _startDate, _endDate), 13, 6)
                         dayDate = _startDate.AddDays(dayIdx)
                         If Not _comodMain.CheckIfPubHolsMatchTimesheet(dayDate, _timesheet.Days(dayDate).PHParts) Then
                             daysToCheck.Add(dayDate)
