@@ -217,6 +217,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         ExecuteAction(frm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(AddressOf _comodMain.RosterPrintDepartments))
         ShowDialogOn(frm, Me)
         RunSecondaryAction(frm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(AddressOf _comodMain.RosterPrintDepartments))
+        frm.Dispose()
 
     End Sub
 
