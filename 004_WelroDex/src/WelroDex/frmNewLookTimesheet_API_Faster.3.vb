@@ -26,7 +26,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 		If GarviDex.FortnightlyTimesheet Then
 			DaysToCheck = 13
 		Else
-			DaysToCheck = 7
+			DaysToCheck = 6
 		End If
 
 		' Stops at the first confirmed day; the result only feeds the permission check below.
@@ -130,15 +130,16 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 					Using mTrans As New AppSettings.ControlHelpers.WaitingOverlay(Me)
 						BeginBusyState(mTrans)
 
-						Dim frmPubholsView As New frmNewLookPubHolsManual(_startDate, _timesheet)
-						frmPubholsView.ShowDialog(Me)
+						Using frmPubholsView As New frmNewLookPubHolsManual(_startDate, _timesheet)
+							frmPubholsView.ShowDialog(Me)
 
-						If frmPubholsView.retCancelled Then
-							Return False
-						End If
+							If frmPubholsView.retCancelled Then
+								Return False
+							End If
 
-						EndBusyState(mTrans)
-						ApplyPublicHolidayParts(_startDate, frmPubholsView.retPubHols)
+							EndBusyState(mTrans)
+							ApplyPublicHolidayParts(_startDate, frmPubholsView.retPubHols)
+						End Using
 					End Using
 				End If
 			End If
