@@ -209,6 +209,8 @@ Namespace WelroDex
                             MessageDialogs.MessageBoxCompat.ShowMessage(Me, JoinThreeStrings(StringTable.StringTable.GetMessageText(983560), _comodMain.StaffName(App.RosterHelpers.CurrentStaff, True, _comodFiles.LocOpts.ShowSurnameLast, row.StaffCode, True, False, "", False), LookupValue(983606)), MsgBoxStyle.OkOnly, Nothing)
                             SetControlVisible(ngrSubmit, True)
                             CType(GetCalcPanel(Me), Control).Visible = False
+                            ShowParentOptions(True, False)
+                            UpdateDepartmentSelection(False, False)
                             Exit Sub
                         End If
                     End If
