@@ -278,7 +278,9 @@ line_finished:
         Dim tsTemp As Core.Timesheet
 
         tsTemp = Nothing
-        _comodSerialise.ReadSubmitted(Me, Username, mdWeekStart, RosterHelpers.CurrentStaff, tsCurrent, tsTemp, Nothing, False, False, False)
+        If Not _comodSerialise.ReadSubmitted(Me, Username, mdWeekStart, RosterHelpers.CurrentStaff, tsCurrent, tsTemp, Nothing, False, False, False) Then
+            Exit Sub
+        End If
 
         If _comodFiles.GarviDex.FortnightlyTimesheet Then
             ceiling = 13
