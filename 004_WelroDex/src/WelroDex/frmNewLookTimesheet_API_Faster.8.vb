@@ -179,7 +179,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
             Dim indx As Integer = row.Cells.Add(New DataGridViewTextBoxCell)
             If _timesheet.PayGroups.Columns(i).IsManual Then
                 Dim manualHoursForThisCol As Single = 0
-                If staffMemFound AndAlso Not staffMem.NotAllowed.Item(_timesheet.PayGroups.Columns(i).Name) Then row.Cells(indx).ReadOnly = True
+                If staffMemFound AndAlso staffMem.NotAllowed.Contains(_timesheet.PayGroups.Columns(i).Name) Then row.Cells(indx).ReadOnly = True
                 ' Once allowances have been saved, the stored split minutes are used. Before that,
                 ' default allowances are filled in only at the staff member's main site.
                 If _timesheet.AllowancesSavedAtLeastOnce Then
