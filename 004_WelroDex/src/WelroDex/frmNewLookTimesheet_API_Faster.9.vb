@@ -199,7 +199,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
         Dim sngHours As Single
 
         ' A column index of -1 means there is nothing to adjust.
-        If intColumn = -1 Then
+        If intGridCol = -1 Then
             Exit Sub
         End If
 
