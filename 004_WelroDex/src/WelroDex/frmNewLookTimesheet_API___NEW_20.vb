@@ -134,12 +134,12 @@ Partial Public Class frmNewLookTimesheet_API
 					End If
 				End If
 
-				' All 14 day slots (0 to 13) of Me._timesheet are filled even for a one-week
+				' All 14 day slots (0 to 13) of tt are filled even for a one-week
 				' period, when ClockTimes2 can be Nothing.
 				Dim dayno As Integer
 				dayno = 0
 				Do Until dayno > 13
-					TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(Me._timesheet, Cloud.Session.Username, _comodFiles.StaffAPI, New List(Of String), Me.StartDate, dayno, readRoster, ClockTimes, ClockTimes2, False, False, ptg, _comodFiles.GarviDex, _comodFiles.SiteSettings, _comodFiles.Groups.At(Me.StartDate), Nothing)
+					TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(tt, Cloud.Session.Username, _comodFiles.StaffAPI, New List(Of String), Me.StartDate, dayno, readRoster, ClockTimes, ClockTimes2, False, False, ptg, _comodFiles.GarviDex, _comodFiles.SiteSettings, _comodFiles.Groups.At(Me.StartDate), Nothing)
 					dayno += 1
 				Loop
 
@@ -172,8 +172,9 @@ Partial Public Class frmNewLookTimesheet_API
 		End If
 
 		' Modal, so this handler does not return until the calendar is closed.
-		Dim calendarView As New frmNewLookViewTimesheetCal(sl, False, Cloud.Session.Username, _comodFiles.LocOpts.ShowSurnameLast, el, Me.StartDate, Me._isReadOnly)
-		calendarView.ShowDialog(Me)
+		Using calendarView As New frmNewLookViewTimesheetCal(sl, False, Cloud.Session.Username, _comodFiles.LocOpts.ShowSurnameLast, el, Me.StartDate, Me._isReadOnly)
+			calendarView.ShowDialog(Me)
+		End Using
 
 	End Sub
 
