@@ -4,7 +4,7 @@ Namespace WelroDex
 Public Class frmNewLookUserLoginAdd
 
     Private Sub frmNewLookUserLoginAdd_Load(sender As Object, e As EventArgs) Handles Me.Load
-        ntbDisplay.Focus()
+        Me.ActiveControl = ntbDisplay.C1TextBox1
     End Sub
 
     ''' <summary>
