@@ -516,8 +516,7 @@ Partial Class frmNewLookViewTimesheetCal
         '
         'noptDateRange
         '
-        Me.noptDateRange.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-            Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.noptDateRange.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.noptDateRange.BackColor = System.Drawing.Color.White
         Me.noptDateRange.Checked = False
