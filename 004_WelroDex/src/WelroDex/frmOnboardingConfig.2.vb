@@ -58,6 +58,7 @@ Partial Public Class frmOnboardingConfig
             ' When no fund matches, the previous suggestion stays in the box.
             If fnd IsNot Nothing Then
                 Dim url As String = fnd.URL
+                If url.ToLower().StartsWith("http://") Then url = url.Substring(7)
                 While Not url.ToLower().Contains("https://")
                     url = "https://" & url
                 End While
