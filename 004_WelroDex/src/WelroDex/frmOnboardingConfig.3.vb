@@ -105,7 +105,7 @@ Partial Public Class frmOnboardingConfig
             If txtEmpContact2Name.Text = String.Empty Then ErrorMessages.Add(RM.GetString("validator_label_txtEmpContact2Name"))
             If txtEmpContact2Email.Text = String.Empty AndAlso txtEmpContact2Mobile.Text = String.Empty AndAlso txtEmpContact2PhNumber.Text = String.Empty Then ErrorMessages.Add(RM.GetString("validator_label_empContact2Email"))
             If txtEmpContact2Mobile.Text <> String.Empty AndAlso Not IsValidInput(txtEmpContact2Mobile.Text) Then ErrorMessages.Add(RM.GetString("validator_label_txtEmpContact2Mobile"))
-            If txtEmpContact2PhNumber.Text <> String.Empty AndAlso Not SportalHelpers.IsValidEmailFormat(txtEmpContact2PhNumber.Text) Then ErrorMessages.Add(RM.GetString("validator_label_txtEmpContact2PhNumber"))
+            If txtEmpContact2PhNumber.Text <> String.Empty AndAlso Not IsValidInput(txtEmpContact2PhNumber.Text) Then ErrorMessages.Add(RM.GetString("validator_label_txtEmpContact2PhNumber"))
 
         End If
 
