@@ -72,13 +72,13 @@ Partial Public Class frmOnboardingConfig
 
                     .Site_Contacts.Add(New Staff_OnBoarding.OnBoardingConfig.OnBoardingContactInfo)
 
-                    .Site_Contacts(1).ContactEmail = Me.txtEmpContact2Email.Text
+                    .Site_Contacts(.Site_Contacts.Count - 1).ContactEmail = Me.txtEmpContact2Email.Text
 
-                    .Site_Contacts(1).ContactMobile = Me.txtEmpContact2Mobile.Text
+                    .Site_Contacts(.Site_Contacts.Count - 1).ContactMobile = Me.txtEmpContact2Mobile.Text
 
-                    .Site_Contacts(1).ContactPhoneNumber = Me.txtEmpContact2PhNumber.Text
+                    .Site_Contacts(.Site_Contacts.Count - 1).ContactPhoneNumber = Me.txtEmpContact2PhNumber.Text
 
-                    .Site_Contacts(1).Contactname = Me.txtEmpContact2Name.Text
+                    .Site_Contacts(.Site_Contacts.Count - 1).Contactname = Me.txtEmpContact2Name.Text
 
                 End If
 
@@ -232,6 +232,14 @@ Partial Public Class frmOnboardingConfig
                         Me.txtEmpContact2PhNumber.Text = .Site_Contacts(1).ContactPhoneNumber
 
                         Me.txtEmpContact2Name.Text = .Site_Contacts(1).Contactname
+
+                    Else
+
+                        chkContact2(False) = False
+                        Me.txtEmpContact2Email.Text = ""
+                        Me.txtEmpContact2Mobile.Text = ""
+                        Me.txtEmpContact2PhNumber.Text = ""
+                        Me.txtEmpContact2Name.Text = ""
 
                     End If
 
