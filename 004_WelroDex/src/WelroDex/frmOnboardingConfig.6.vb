@@ -144,7 +144,7 @@ Partial Public Class frmOnboardingConfig
         Dim AppConfig As New OnBoardingConfig
         AppConfig.SiteCode = CurrentSiteCode
         MapInputsFromToConfig(AppConfig, True)
-        SportalHelpers.ApplyConfigUpdate(AppConfig, OnBoardingConfig.eUpdateactions.Delete)
+        SportalHelpers.ApplyConfigUpdate(AppConfig, OnBoardingConfig.eUpdateactions.Save)
         ' Reloading shows the stored settings after saving.
         InitFields()
         MessageBoxCompat.ShowMessage(Me, "Settings were successfully saved.", MsgBoxStyle.OkOnly, Nothing)
