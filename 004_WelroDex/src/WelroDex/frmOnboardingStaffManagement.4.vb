@@ -71,10 +71,12 @@ Partial Public Class frmOnboardingStaffManagement
                 Else
                     _dteDOB.Value = .DOB.ToString("d")
                 End If
-                ' With no gender stored, the previous selection stays. Reading back only writes
+                ' With no gender stored, the selection is cleared. Reading back only writes
                 ' Gender when an item is selected, so an existing value is kept.
                 If .Gender <> "" Then
                     cmbgender.SelectedItem = .Gender
+                Else
+                    cmbgender.SelectedIndex = -1
                 End If
                 chkNonPayrollStaff.Checked = .NonPayrollStaff
                 chkDoNotSendToCentral.Checked = .DoNotSendToCentralisedPayroll
@@ -221,6 +223,11 @@ Partial Public Class frmOnboardingStaffManagement
         RaiseEvent InformationChanged()
         If EntryMode = eFormEntryMode.FromStaffEdit Then
             Me.Close()
+        Else
+            CurrentOnboardEmployee = New OnBoardingStaffInfo
+            CurrentOnboardEmployee.PinCode = GetNewPin()
+            CurrentOnboardEmployee.Employee_Client_Prompts = New UserPromptSections
+            _txtPinCode.Text = CurrentOnboardEmployee.PinCode
         End If
     End Sub
 
