@@ -184,7 +184,7 @@ Partial Public Class frmOnboardingStaffManagement
         Dim SaveName As String
         Dim fd As SaveFileDialog
         Dim tempName As String = CurrentOnboardEmployee.TFNDeclarationAttachment.FileStoreFileName
-        SFNFilename = Mid(tempName, InStrRev(tempName, "\"))
+        SFNFilename = Mid(tempName, InStrRev(tempName, "\") + 1)
         fd = New SaveFileDialog
         DefaultFileName = CurrentOnboardEmployee.FirstName & "_" & CurrentOnboardEmployee.SurName & "_" & SFNFilename
         fd.FileName = DefaultFileName
