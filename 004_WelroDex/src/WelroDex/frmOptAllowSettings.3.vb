@@ -121,7 +121,7 @@ Namespace WelroDex
             For j As Integer = 0 To roles.Count - 1
                 ' Only the first role with a given name gets a row, so roles sharing a name share
                 ' one allowance row.
-                If mydt.Select("Role = '" & roles(j).Name & "'").Length <= 0 Then
+                If mydt.Select("Role = '" & roles(j).Name.Replace("'", "''") & "'").Length <= 0 Then
                     dr = mydt.NewRow
                     agencyName = roles(j).Name
                     Dim role As clGroups.clRole = roles(j)
@@ -159,10 +159,10 @@ Namespace WelroDex
                         End If
                     End If
 
-                    ' This compares against the literal display text. Yes/No rows drop any default
+                    ' This compares against the Yes/No display text. Yes/No rows drop any default
                     ' value and reset the limits to the column defaults, 0 and 999, so saved
                     ' numeric limits are not carried on such rows.
-                    If dr("Type") = "Yes/No" Then
+                    If dr("Type") = GetPromptTypeDescription(AllowancePromptType.Yes_Or_No) Then
                         dr("DefVal") = Nothing
                         dr("MinV") = 0
                         dr("MaxV") = 999
