@@ -91,7 +91,7 @@ Public Class frmOptions
         linkedUser.PayGroupOnTSSummary = chkShowPayGroupsOnTSSummary.Checked
         linkedUser.MinimumHoursOnTSSummary = chkMinHoursOnTS.Checked
 
-        linkedUser.JobCostByRole = chkJobCostByRole.Checked
+        linkedUser.JobCostByRole = If(GlobalSettings.MYOB.ByRole OrElse GlobalSettings.Parallel.ByRole, GlobalSettings.JobCostByRole, chkJobCostByRole.Checked)
 
         WriteUserSettingsAPI2_0(Me, Username, locUser, linkedUser, True, False)
 
