@@ -69,7 +69,7 @@ Partial Public Class frmPayLevel
         If Me.mblnAgeBased Then
             For i = 0 To Me.lvwOverride.Items.Count - 1
                 If Not Me.lvwOverride.Items(i).Checked Then
-                    iCol = i
+                    iCol = If(_comodFiles.GarviDex.MapPayLevelsToMeridianPayClasses, i + i, i)
                     If Me.mblnAgeBased Then
                         iCol = iCol + 1
                     End If
@@ -624,6 +624,7 @@ Partial Public Class frmPayLevel
         strReportTitle = StringTable.StringTable.GetMessageText(355538)
         frmPrint = New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(355560), StringTable.StringTable.GetMessageText(355538), strReportTitle, objPrintData, New ObsaTo.Core.CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
         frmPrint.ShowDialog(Me.ParentForm)
+        frmPrint.Dispose()
     End Sub
 
     Private Sub frmPayLevel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
