@@ -331,21 +331,16 @@ Public Class frmPayLevelsByPayGroup
         ' The target is one place above. From the top the index is -1, so the item wraps to the
         ' end.
         I = lvwLevel.Items.IndexOf(CType(lvwItem, System.Windows.Forms.ListViewItem)) - 1
-        mPayLevel = GlocPayLevels.Item(lvwLevel.SelectedItems(0).Index)
+        mPayLevel = CType(CType(lvwItem, System.Windows.Forms.ListViewItem).Tag, clPayLevels.clLevel)
 
         If I >= 0 And I < lvwLevel.Items.Count Then
             lvwLevel.Items.Remove(CType(lvwLevel.SelectedItems(0), System.Windows.Forms.ListViewItem))
             lvwLevel.Items.Insert(I, lvwItem)
-
-            GlocPayLevels.RemoveAt(lvwLevel.SelectedItems(0).Index)
-            GlocPayLevels.Insert(I, mPayLevel)
         Else
             lvwLevel.Items.Remove(CType(lvwLevel.SelectedItems(0), System.Windows.Forms.ListViewItem))
             lvwLevel.Items.Insert(lvwLevel.Items.Count, lvwItem)
-
-            GlocPayLevels.RemoveAt(lvwLevel.SelectedItems(0).Index)
-            GlocPayLevels.Insert(GlocPayLevels.Count, mPayLevel)
         End If
+        ' The list order reaches GlocPayLevels when the list is next stored.
 
     End Sub
 
@@ -362,21 +357,16 @@ Public Class frmPayLevelsByPayGroup
 
         ' The target is one place below. From the bottom the item wraps to the top.
         I = lvwLevel.Items.IndexOf(CType(lvwItem, System.Windows.Forms.ListViewItem)) + 1
-        mPayLevel = _comodFiles.PayLevels.Item(lvwLevel.SelectedItems(0).Index)
+        mPayLevel = CType(CType(lvwItem, System.Windows.Forms.ListViewItem).Tag, clPayLevels.clLevel)
 
         If I >= 0 And I < lvwLevel.Items.Count Then
             lvwLevel.Items.Remove(CType(lvwLevel.SelectedItems(0), System.Windows.Forms.ListViewItem))
             lvwLevel.Items.Insert(I, lvwItem)
-
-            _comodFiles.PayLevels.RemoveAt(lvwLevel.SelectedItems(0).Index)
-            _comodFiles.PayLevels.Insert(I, mPayLevel)
         Else
             lvwLevel.Items.Remove(CType(lvwLevel.SelectedItems(0), System.Windows.Forms.ListViewItem))
             lvwLevel.Items.Insert(0, lvwItem)
-
-            _comodFiles.PayLevels.RemoveAt(lvwLevel.SelectedItems(0).Index)
-            _comodFiles.PayLevels.Insert(0, mPayLevel)
         End If
+        ' The list order reaches GlocPayLevels when the list is next stored.
 
     End Sub
 
