@@ -126,6 +126,10 @@ Namespace WelroDex
 
                 ' Staff details are read as at seven days before the key date.
                 If Not StaffUtilsv2_0.modAPIStaffv2_0.ReadDetail(Me, siteName, p.AddDays(-7), staffDetails, True) Then
+                    RemoveHandler timeD.ProgressChanged, AddressOf OnProgressChanged
+                    pnlProgress.Visible = False
+                    UnlockForm(Me, True, False)
+                    GarviDex.StartingWeekDayIndex = weekdayIndex
                     Return False
                 End If
 
@@ -232,6 +236,8 @@ Namespace WelroDex
             Helpers2.SkinModule.SkinFormAndFitScreen(frm, True)
 
             CType(frm, DepartmentPrinting.PrintOptionsForm).ShowDialog()
+
+            frm.Dispose()
 
         End Sub
 
