@@ -245,8 +245,9 @@ Partial Public Class frmPayroll_API
 
         If Not AccrualReports.AccrualComparers.BuildTimesheetReport(Me, ReportTitle, ReportOption, PrintData, StoreNames, SiteIndices, dtpEndingOn.Value, StartingOn) Then Exit Sub
 
-        Dim PrintForm As New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(365034), StringTable.StringTable.GetMessageText(365072), ReportTitle, PrintData, New ObsaTo.Core.CustomisedAward, True, ReportOption, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
-        PrintForm.ShowDialog()
+        Using PrintForm As New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(365034), StringTable.StringTable.GetMessageText(365072), ReportTitle, PrintData, New ObsaTo.Core.CustomisedAward, True, ReportOption, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
+            PrintForm.ShowDialog()
+        End Using
     End Sub
 #End If
 
