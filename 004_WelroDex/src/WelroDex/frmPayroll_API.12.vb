@@ -57,7 +57,9 @@ Partial Public Class frmPayroll_API
 
             If IsPrimaryApi AndAlso MoreThanOneTimesheet Then
 
-                rRes = New frmParallelSettingsDBSelector().ShowDialog(Me)
+                Using selector As New frmParallelSettingsDBSelector()
+                    rRes = selector.ShowDialog(Me)
+                End Using
 
                 ' Cancel ends the whole run before any store is checked. No selects the parallel
                 ' settings, and any other result keeps the primary settings.
@@ -294,17 +296,18 @@ Partial Public Class frmPayroll_API
                 Select Case GarvidexSettings.PayrollFormat
                     Case enmPayrollFormat.QUICKBOOKS, enmPayrollFormat.RECKON_HOSTED, enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE
                     Case Else
-                        Dim r As New frmPromptCred(GarvidexSettings.PayrollFormat)
-                        r.ShowDialog(Me)
+                        Using r As New frmPromptCred(GarvidexSettings.PayrollFormat)
+                            r.ShowDialog(Me)
 
-                        If r.retCancelled Then
-                            pnlProgress.Visible = False
-                            Me.Enabled = True
-                            Exit Sub
-                        End If
+                            If r.retCancelled Then
+                                pnlProgress.Visible = False
+                                Me.Enabled = True
+                                Exit Sub
+                            End If
 
-                        PayrollSystemUserID = r.retUserID
-                        PayrollSystemPassword = r.retPassword
+                            PayrollSystemUserID = r.retUserID
+                            PayrollSystemPassword = r.retPassword
+                        End Using
                 End Select
 
             End If
@@ -317,62 +320,65 @@ Partial Public Class frmPayroll_API
         ' These handlers are attached only for the export call and removed straight after it.
         AddHandler DB.Progress_Changed, AddressOf UpdateProgress
         AddHandler DB.GetStaffFile, AddressOf ReadStaffMember
+        Try
 
-        With Mappings
+            With Mappings
 
-            Dim ResetStatus As Boolean = False
+                Dim ResetStatus As Boolean = False
 
-            ' This applies only to a Xero primary payroll run by a system engineer whose status is
-            ' not already AUTO. The change lasts for this run only.
-            If UsingXero(False) AndAlso
-                _comodFiles.Access.IsSystemEngineer AndAlso
-                .TimesheetStatus <> "AUTO" Then
-                If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Set Timesheet Status to 'AUTO' for this Parallel Payroll Run?", MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
-                    ResetStatus = True
-                    .TimesheetStatus = "AUTO"
+                ' This applies only to a Xero primary payroll run by a system engineer whose status is
+                ' not already AUTO. The change lasts for this run only.
+                If UsingXero(False) AndAlso
+                    _comodFiles.Access.IsSystemEngineer AndAlso
+                    .TimesheetStatus <> "AUTO" Then
+                    If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Set Timesheet Status to 'AUTO' for this Parallel Payroll Run?", MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.Yes Then
+                        ResetStatus = True
+                        .TimesheetStatus = "AUTO"
+                    End If
                 End If
-            End If
 
-            ' Local options are read so that TSOutputPath is current for the export, and written
-            ' back after it.
-            ReadLocOpts(Me, "", "")
+                ' Local options are read so that TSOutputPath is current for the export, and written
+                ' back after it.
+                ReadLocOpts(Me, "", "")
 
-            ' PrintData1 is replaced by the individual totals the export returns. PrintData2 is
-            ' passed in and shown afterwards as the pay-group totals.
-            PrintData1 = DB.PerformCentralExport(Me,
-                                    False,
-                                    GarvidexSettings,
-                                    Mappings,
-                                    _centralExportPrefix,
-                                    _comodFiles.LocOpts.Control.TSOutputPath,
-                                    App.RosterHelpers.ConvertPayrollItems(PayrollList),
-                                    dtpEndingOn.Value,
-                                    PayrollSystemUserID,
-                                    PayrollSystemPassword,
-                                    App.RosterHelpers.HeaderTitle,
-                                    App.RosterHelpers.HeaderSubtitle,
-                                    .DoNotUpdateHourlyRates,
-                                    True,
-                                    PrintData2,
-                                    .OnlyCheckHourlyRates,
-                                    .AllocTSToDay,
-                                    .NoNegOneTS,
-                                    _comodFiles.GarviDex.CreateUnreallocTS,
-                                    AddressOf CentralisedReadPayGroups)
-            WriteLocOpts(Me)
+                ' PrintData1 is replaced by the individual totals the export returns. PrintData2 is
+                ' passed in and shown afterwards as the pay-group totals.
+                PrintData1 = DB.PerformCentralExport(Me,
+                                        False,
+                                        GarvidexSettings,
+                                        Mappings,
+                                        _centralExportPrefix,
+                                        _comodFiles.LocOpts.Control.TSOutputPath,
+                                        App.RosterHelpers.ConvertPayrollItems(PayrollList),
+                                        dtpEndingOn.Value,
+                                        PayrollSystemUserID,
+                                        PayrollSystemPassword,
+                                        App.RosterHelpers.HeaderTitle,
+                                        App.RosterHelpers.HeaderSubtitle,
+                                        .DoNotUpdateHourlyRates,
+                                        True,
+                                        PrintData2,
+                                        .OnlyCheckHourlyRates,
+                                        .AllocTSToDay,
+                                        .NoNegOneTS,
+                                        _comodFiles.GarviDex.CreateUnreallocTS,
+                                        AddressOf CentralisedReadPayGroups)
+                WriteLocOpts(Me)
 
-            If ResetStatus Then
-                ' DRAFT is set only when AUTO was applied above.
-                .TimesheetStatus = "DRAFT"
-            End If
+                If ResetStatus Then
+                    ' DRAFT is set only when AUTO was applied above.
+                    .TimesheetStatus = "DRAFT"
+                End If
 
-        End With
+            End With
 
-        RemoveHandler DB.Progress_Changed, AddressOf UpdateProgress
-        RemoveHandler DB.GetStaffFile, AddressOf ReadStaffMember
+        Finally
+            RemoveHandler DB.Progress_Changed, AddressOf UpdateProgress
+            RemoveHandler DB.GetStaffFile, AddressOf ReadStaffMember
 
-        pnlProgress.Visible = False
-        Me.Enabled = True
+            pnlProgress.Visible = False
+            Me.Enabled = True
+        End Try
 
         ' Both reports empty means no hours were found for any selected site, so nothing is shown
         ' but the message.
