@@ -96,7 +96,7 @@ Partial Public Class frmPayroll_API
                                 If Not TryReadNodeValue(sPayrollEmployeeNodeIDStart & CStr(iNodes + 1), NewNodes(0).ChildNodes, FirstName, "FirstName", AttributesMustExist:=True) Then
                                     Return TimesheetExceptions
                                 End If
-                                If Not TryReadNodeValue(sPayrollEmployeeNodeIDStart & CStr(iNodes + 1), NewNodes(0).ChildNodes, MiddleNames, "MiddleNames", AttributesMustExist:=True) Then
+                                If Not TryReadNodeValue(sPayrollEmployeeNodeIDStart & CStr(iNodes + 1), NewNodes(0).ChildNodes, MiddleNames, "MiddleNames", AttributesMustExist:=False, NodeIsOptional:=True) Then
                                     Return TimesheetExceptions
                                 End If
                                 ' Used only as the label in suppressed messages. An empty
@@ -115,6 +115,8 @@ Partial Public Class frmPayroll_API
                                 If Not TryReadNodeValue(FullFirstName, NewNodes(0).ChildNodes, Surname, "LastName", AttributesMustExist:=False, SuppressMessages:=True) Then
                                     Surname = ""
                                 End If
+                                Dim sOrdinaryEarningsRateID As String = ""
+                                TryReadNodeValue(FullFirstName, NewNodes(0).ChildNodes, sOrdinaryEarningsRateID, "OrdinaryEarningsRateID", AttributesMustExist:=False, SuppressMessages:=True, NodeIsOptional:=True)
                                 ' NewNodes is passed as the output, so from here on it holds the
                                 ' EarningsLines children, not the employee record. If the path is
                                 ' missing, BaseRate stays 0.
@@ -122,7 +124,7 @@ Partial Public Class frmPayroll_API
                                     For iNewNodes = 0 To NewNodes.Count - 1
                                         Dim sEarningsRateID As String = ""
                                         If TryReadNodeValue(FullFirstName, NewNodes(iNewNodes).ChildNodes, sEarningsRateID, "EarningsRateID", AttributesMustExist:=False, SuppressMessages:=True) Then
-                                            If sEarningsRateID = Surname Then
+                                            If sEarningsRateID = sOrdinaryEarningsRateID Then
                                                 Dim sAmount As String = ""
                                                 TryReadNodeValue(FullFirstName, NewNodes(iNewNodes).ChildNodes, sAmount, "RatePerUnit", AttributesMustExist:=False, SuppressMessages:=True)
                                                 ' An empty or non-numeric RatePerUnit makes CSng
