@@ -108,6 +108,7 @@ Partial Public Class frmPayroll_API
                     Dim lTitle As String = StringTable.StringTable.GetMessageText(366526) & Format(Me.dtpEndingOn.Value, StringTable.StringTable.GetMessageText(131546))
                     Dim lPrintForm As New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(310908), StringTable.StringTable.GetMessageText(310908), lTitle, lPrintData, New ObsaTo.Core.CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
                     lPrintForm.ShowDialog(Me)
+                    lPrintForm.Dispose()
                     Exit Sub
                 End If
             Else
