@@ -100,7 +100,7 @@ Partial Public Class frmPayroll_API
                                     wpopt = sts.PayGroups.Roles(wpI).Rules(wpC).Col
                                     wcI = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.IndexOfColumn(allts.PayGroups, wpopt)
                                     If wcI <> -1 Then
-                                        ntp = allts.PayGroups.Columns(wcI).NotToPayroll
+                                        ntp = ntp OrElse allts.PayGroups.Columns(wcI).NotToPayroll
                                     End If
                                 Next
                             End If
