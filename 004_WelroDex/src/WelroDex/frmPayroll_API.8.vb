@@ -69,6 +69,7 @@ Partial Public Class frmPayroll_API
             strHeadings = StringTable.StringTable.GetMessageText(362542) & Format(dtpEndingOn.Value, StringTable.StringTable.GetMessageText(12760))
             frmPrint = New DepartmentPrinting.PrintOptionsForm(StringTable.StringTable.GetMessageText(362568), StringTable.StringTable.GetMessageText(362592), strHeadings, oAlsatia.ExceptionReport, New CustomisedAward(), False, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
             frmPrint.ShowDialog(Me)
+            frmPrint.Dispose()
         End If
         oCPt = Nothing
 
