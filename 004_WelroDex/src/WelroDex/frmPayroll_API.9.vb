@@ -59,10 +59,10 @@ Partial Public Class frmPayroll_API
         Dim dtCompanyPeriodStart As Date, dtCompanyPeriodEnd As Date, dtThisWeekEnd As Date
         Dim Weeksites As List(Of String)
 
-        ' Formatting and parsing back drops the time of day. The period is 14 days including both
+        ' Taking the date part drops the time of day. The period is 14 days including both
         ' ends, so ending on the 14th starts on the 1st.
-        dtCompanyPeriodStart = CDate(Format(dtpEndingOn.Value, "dd/MM/yyyy")).AddDays(-13)
-        dtCompanyPeriodEnd = CDate(Format(dtpEndingOn.Value, "dd/MM/yyyy"))
+        dtCompanyPeriodStart = dtpEndingOn.Value.Date.AddDays(-13)
+        dtCompanyPeriodEnd = dtpEndingOn.Value.Date
         ' With a period starting on the 1st, this gives the 8th, the end of the first week.
         dtThisWeekEnd = dtCompanyPeriodStart.AddDays(7)
 
@@ -104,11 +104,6 @@ Partial Public Class frmPayroll_API
                                 ' fortnightly timesheet at a store not processed weekly; otherwise
                                 ' it is the first week's end.
                                 If Staff.Items(i2).TerminationDate.Value < If(_comodFiles.GarviDex.FortnightlyTimesheet, If(_comodFiles.GarviDex.Sites(GarviDexSiteIndex_actual).ProcessWeekly, dtThisWeekEnd, dtCompanyPeriodStart), dtThisWeekEnd) Then
-                                    Continue For
-                                End If
-                                ' A termination date after the period end also skips that work
-                                ' area.
-                                If Staff.Items(i2).TerminationDate.Value > dtCompanyPeriodEnd Then
                                     Continue For
                                 End If
                             End If
