@@ -103,7 +103,7 @@ Partial Public Class frmPortalSetup
 
             For Each rdr In tbl.Rows
 
-                If SiteList.ContainsKey(rdr("LinkedSiteCode") & rdr("LinkedStaffCode")) Then
+                If SiteList.ContainsKey(rdr("LinkedSiteCode")) Then
                     Continue For
                 End If
 
