@@ -90,10 +90,11 @@ lbl_ExitProc:
             Dim sportaluser As New clPortalLoginRec
 
             sqlconx.ConnectionOpen()
-
-            sportaluser.ReadByEmail(StaffEmail, "")
-
-            sqlconx.ConnectionClose()
+            Try
+                sportaluser.ReadByEmail(StaffEmail, "")
+            Finally
+                sqlconx.ConnectionClose()
+            End Try
 
             Return sportaluser
         End Function
