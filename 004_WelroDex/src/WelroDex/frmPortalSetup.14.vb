@@ -22,8 +22,8 @@ Partial Public Class frmPortalSetup
                                     iU.Squote(iU.EscapeSql(EmailType.Trim)) & ", " &
                                     iU.Squote(iU.EscapeSql(ApprovalEmailAddr.Trim)) & ", " &
                                     iU.Squote(iU.EscapeSql(ApprovalName.Trim)) & ", " &
-                                    iU.Squote(iU.EscapeSql(WhoChanged)) & ", " &
-                                    iU.Squote(iU.EscapeSql(WhenChanged)) &
+                                    iU.Squote(iU.EscapeSql(WhenChanged)) & ", " &
+                                    iU.Squote(iU.EscapeSql(WhoChanged)) &
                                   ")")
             End If
 
@@ -126,16 +126,17 @@ Partial Public Class frmPortalSetup
         End Sub
 
         ''' <summary>
-        ''' Decides between update and insert by reading into a separate instance, so this object's
-        ''' own fields are never overwritten by the stored row. Whichever path runs writes this
-        ''' object's current values, and its EmailAddress selects the row. If writes are disabled,
-        ''' both paths do nothing.
+        ''' Decides between update and insert by reading into a separate instance; only the stored
+        ''' RecoverRequestID is copied into this object, so its other fields are not overwritten by
+        ''' the stored row. Whichever path runs writes this object's current values, and its
+        ''' EmailAddress selects the row. If writes are disabled, both paths do nothing.
         ''' </summary>
         Public Sub DoAdUpdate(staffEmail As String)
 
             Dim x As New cls_PasswordRecovery
 
             If x.DoRead(staffEmail) Then
+                RecoverRequestID = x.RecoverRequestID
                 DoUpdate()
             Else
                 DoAdd()
@@ -162,7 +163,7 @@ Partial Public Class frmPortalSetup
 
             Dim Results As DataTable
 
-            Results = Get_SportalTable(" Select Code_Type as UID, [Code] as Description, * From tblCodes " &
+            Results = Get_SportalTable(" Select CodesID as UID, [Code] as Description, * From tblCodes " &
                                        " Where Code_Type = " & _helper.Squote(_helper.EscapeSql(CodeType)) & " And " &
                                              " [Code] = " & _helper.Squote(_helper.EscapeSql(Code)) & " And " &
                                              " [Filter] = " & _helper.Squote(_helper.EscapeSql(Filter)))
