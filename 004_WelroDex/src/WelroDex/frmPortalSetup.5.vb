@@ -84,7 +84,7 @@ Partial Public Class frmPortalSetup
             grdStaff.Cols(CStr(LookupResourceString(735806))).Visible = True
 
         Catch ex As Exception
-
+            ShowErrorMessage(ex)
         End Try
 
     End Sub
