@@ -21,6 +21,7 @@ Partial Public Class frmPortalSetup
         pnlAllowStaff.Visible = False
         pnlEmailReceive.Visible = False
         pnlViewCompleteRoster.Visible = False
+        pnlOverlap.Visible = False
         If rdAdvanced.Checked Then
             lblSetupType.Text = LookupResourceString(704898)
         Else
@@ -67,6 +68,8 @@ Partial Public Class frmPortalSetup
 
         If rd_Yes_Allowleave.Checked Then
             pnlAllowStaff.Visible = True
+            lblEmailAdminLeave.Visible = True
+            lblEmailAdminLeaveYesNo.Visible = True
             If chkEmailStaffLeave.Checked Or chkBackDateLeave.Checked Or chkEmailAdminLeave.Checked Or chkAllowLVIntoPubRoster.Checked Then
                 If chkAllowLVIntoPubRoster.Checked Then
                     pnlOverlap.Visible = True
