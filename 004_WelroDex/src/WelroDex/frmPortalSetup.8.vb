@@ -44,7 +44,9 @@ Namespace WelroDex
 
                 strErr = ""
                 ' The staff update is sent before any site fields are saved.
-                modSportal.Send_UpdateStaffForSportal(_selectedStaffName, strErr)
+                If Not modSportal.Send_UpdateStaffForSportal(_selectedStaffName, strErr) Then
+                    MessageDialogs.MessageBoxCompat.ShowMessage(Me, strErr, MsgBoxStyle.OkOnly, Nothing)
+                End If
 
                 oSite = _customerSitesList
                 oSiteStaff = New cls_SiteStaffLink
@@ -301,7 +303,11 @@ Namespace WelroDex
 
                         strErr = ""
                         ' The link is mirrored whichever path above created or updated it.
-                        BridaToStaffLinkSync.StaffLinkMirror.MirrorSiteStaffLink(oSiteStaff, strErr)
+                        If Not BridaToStaffLinkSync.StaffLinkMirror.MirrorSiteStaffLink(oSiteStaff, strErr) Then
+                            Cursor = Cursors.Default
+                            MessageDialogs.MessageBoxCompat.ShowMessage(Me, strErr, MsgBoxStyle.OkOnly, Nothing)
+                            Exit Sub
+                        End If
 
                         SendWelcomeEmail(_customerSitesList, oStaff)
 
@@ -350,7 +356,7 @@ Namespace WelroDex
                                         ' (DBNull, empty or numeric zero), so an ID already stored
                                         ' on the link is never overwritten.
                                         If IsDBNull(oSiteStaff.StaffID) OrElse String.IsNullOrEmpty(oSiteStaff.StaffID) OrElse Val(oSiteStaff.StaffID) = 0 Then
-                                            oSiteStaff.StaffID = strBlankStaffID
+                                            oSiteStaff.StaffID = oStaff.ReadStaffID(strStaffEmail, "")
                                         End If
 
                                         ' The link is kept only if it grants at least one right
