@@ -99,7 +99,7 @@ Partial Public Class frmPortalSetup
                     ' The first matching row ends the scan; a grid with no rows leaves
                     ' adminSelected False and blocks the page.
                     For i = 0 To ExpGrid.Rows.Count - 1
-                        If ExpGrid.GetData(i, iyColumn).ToString = "" Then
+                        If ExpGrid.GetData(i, iyColumn) IsNot Nothing AndAlso ExpGrid.GetData(i, iyColumn).ToString = "" Then
                             adminSelected = True
                             Exit For
                         End If
@@ -117,7 +117,7 @@ Partial Public Class frmPortalSetup
                         isValid = False
                         sMessage = ""
                         MessageDialogs.MessageBoxCompat.ShowMessage(Me, sMessage, MsgBoxStyle.OkOnly, Nothing)
-                        txtAdminEmailsForLeave.Focus()
+                        If txtAdminstaffname.Text = "" Then txtAdminstaffname.Focus() Else txtemailaddressforadmin.Focus()
                         Return isValid
                     ElseIf modSportal.Get_SportalTable("" & "" & _nameFormatter.Squote(_selectedStaffName.ToString) & "" & _nameFormatter.Squote(Trim(txtemailaddressforadmin.Text)) & "").Rows.Count <> 0 Then
                         sMessage = ""
