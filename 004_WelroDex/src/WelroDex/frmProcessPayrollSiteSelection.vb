@@ -25,8 +25,8 @@ Public Class frmProcessPayrollSiteSelection
         Dim startDayOffset As Integer = Weekday(dtPeriod.AddDays(-IIf(_comodFiles.GarviDex.FortnightlyTimesheet = True, 13, 6)), FirstDayOfWeek.Monday) - 1 - _comodFiles.GarviDex.StartingWeekDayIndex
 
         blAlternateWeek = False
-        dtEnding = CDate(Format(dtpEndingOn.Value, "dd/mm/yyyy"))
-        dtCycle = CDate(Format(_comodFiles.GarviDex.CentralisedPayrollStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet = True, 13, 6) + startDayOffset), "dd/mm/yyyy"))
+        dtEnding = dtpEndingOn.Value.Date
+        dtCycle = _comodFiles.GarviDex.CentralisedPayrollStartDate.AddDays(IIf(_comodFiles.GarviDex.FortnightlyTimesheet = True, 13, 6) + startDayOffset).Date
         ' A week ending before the first cycle lists no sites.
         If dtCycle > dtEnding Then Exit Sub
 
