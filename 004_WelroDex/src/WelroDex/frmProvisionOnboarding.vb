@@ -50,8 +50,20 @@ Public Class frmProvisionOnboarding
 
     Private Sub UpdateSuperFundList()
         ' Retrieve the list of super funds
-        Dim Response As WebResponse = WebRequest.Create(TenantCode).GetResponse
-        Dim CSVFile As String = New System.IO.StreamReader(Response.GetResponseStream).ReadToEnd
+        Dim CSVFile As String = ""
+        Try
+            Using Response As WebResponse = WebRequest.Create(TenantCode).GetResponse
+                Using Reader As New System.IO.StreamReader(Response.GetResponseStream)
+                    CSVFile = Reader.ReadToEnd
+                End Using
+            End Using
+        Catch ex As WebException
+            MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            Exit Sub
+        Catch ex As System.IO.IOException
+            MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
+            Exit Sub
+        End Try
         If CSVFile = "" Then Exit Sub
 
         Dim LineSplit() As String = CSVFile.Split(New Char() {ControlChars.Cr, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
