@@ -161,7 +161,7 @@ Partial Public Class frmPubHols
                 frm = New frmPubHolsAdd(Me, Now())
             End If
         ElseIf AppSettings.ControlHelpers.CaptureInProgress Then
-            frm = New frmNewLookPubHolsAdd(DirectCast(CObj(Me), frmNewLookSettingsPublicHolidays), Now())
+            frm = New frmNewLookPubHolsAdd(DirectCast(CObj(Me), frmNewLookSettingsPublicHolidays), CType(lvwPubHols.Items(0).Tag, clPubHols.Entry).DateValue)
         Else
             frm = New frmPubHolsAdd(Me, CType(lvwPubHols.Items(0).Tag, clPubHols.Entry).DateValue)
         End If
