@@ -18,8 +18,9 @@ Public Class frmPublish
     End Sub
 
     Private Sub btnEmail_Click(sender As Object, e As EventArgs) Handles btnEmail.Click
-        Dim f As New frmEmailRosters_API
-        f.ShowDialog(Me)
+        Using f As New frmEmailRosters_API
+            f.ShowDialog(Me)
+        End Using
         Me.Close()
     End Sub
 
@@ -35,7 +36,9 @@ Public Class frmPublish
                 End Try
             End If
         Else
-            Call New frmSMS().ShowDialog(Me)
+            Using fSms As New frmSMS()
+                fSms.ShowDialog(Me)
+            End Using
         End If
         ' Reached on every branch, including when the user declines or the browser fails to open.
         Me.Close()
@@ -57,7 +60,11 @@ Public Class frmPublish
             Me.Close()
             Exit Sub
         End If
-        frm.ShowDialog(Me)
+        Try
+            frm.ShowDialog(Me)
+        Finally
+            frm.Dispose()
+        End Try
         Me.Close()
 
     End Sub
