@@ -64,7 +64,7 @@ Partial Public Class frmQualification_API
                 For PCounter = 0 To eEmployee.Sites.Count - 1
                     ' The current site was already handled above.
                     If Not eEmployee.Sites(PCounter) = eSite Then
-                        For iQualVal = 1 To RosterRules2.StaffRosterHelpers.GetQualifications(CStr(eEmployee.Sites(PCounter)), eEmployee.Code).Count - 1
+                        For iQualVal = 0 To RosterRules2.StaffRosterHelpers.GetQualifications(CStr(eEmployee.Sites(PCounter)), eEmployee.Code).Count - 1
                             sData = RosterRules2.StaffRosterHelpers.GetQualifications(CStr(eEmployee.Sites(PCounter)), eEmployee.Code).Keys(iQualVal)
 
                             If Not QualList.Contains(sData) Then
