@@ -99,7 +99,7 @@ Partial Public Class frmQualification_API
 
             If chkCentralControl.Checked Then
 
-                For siteIndex = 1 To sites.Count - 1
+                For siteIndex = 0 To sites.Count - 1
 
                     ' The current site was already cleared above.
                     If Not sites(siteIndex) = siteName Then
