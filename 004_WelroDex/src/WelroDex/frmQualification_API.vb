@@ -92,7 +92,7 @@ Partial Public Class frmQualification_API
         Dim EditName As String
         Dim ix As Integer
 
-        Dim _QualCreate As frmQualificationCreate = New frmQualificationCreate
+        Dim _QualCreate As frmQualificationCreate
         ' Either form is then used only through frmQualificationCreate members.
         If AppSettings.ControlHelpers.CaptureInProgress Then
             _QualCreate = New frmNewLookQualificationCreate
@@ -129,6 +129,8 @@ Partial Public Class frmQualification_API
             ' The new row is selected first, so only the new qualification's columns stay visible.
             RefreshEmployeeGrid()
         End If
+
+        _QualCreate.Dispose()
 
     End Sub
 
