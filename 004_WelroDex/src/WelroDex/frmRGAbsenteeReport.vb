@@ -444,9 +444,9 @@ Namespace WelroDex
                             EntryIndex = -1
                             ClockTimesIndex = -1
                             For ClockIter As Integer = 0 To AllClockTimes.Count - 1
-                                ' Both bounds together match only a clock-times record whose
-                                ' StartDate equals ReportDay exactly.
-                                If AllClockTimes(ClockIter).StartDate <= ReportDay AndAlso AllClockTimes(ClockIter).StartDate >= ReportDay Then
+                                ' Both bounds together match the clock-times record whose
+                                ' StartDate to EndDate range covers ReportDay.
+                                If AllClockTimes(ClockIter).StartDate <= ReportDay AndAlso AllClockTimes(ClockIter).EndDate >= ReportDay Then
                                     EntryIndex = StaffEntryLookup.EntryLookupModule.FindEntryIndex(AllClockTimes(ClockIter).Days(ReportDay), StaffMongoId)
                                     ' ClockList is set only when this staff entry has times.
                                     ' ClockTimesIndex is set as soon as a record for the day is
@@ -484,13 +484,6 @@ Namespace WelroDex
                                 Next
                             End If
 
-                            ' When no report-role minutes were rostered, the matching timesheet
-                            ' minutes take their place as the expected figure.
-                            ExpectedMins = CInt(RosteredMins)
-                            If ExpectedMins = 0 Then
-                                ExpectedMins = CInt(TimesheetMins)
-                            End If
-
                             If RosteredMins = 0 Then
                                 LeaveMins = 0
                                 If DayLeave IsNot Nothing Then
@@ -501,6 +494,13 @@ Namespace WelroDex
                                     Next
                                 End If
                                 RosteredMins = LeaveMins
+                            End If
+
+                            ' When no report-role or leave minutes were found, the matching
+                            ' timesheet minutes take their place as the expected figure.
+                            ExpectedMins = CInt(RosteredMins)
+                            If ExpectedMins = 0 Then
+                                ExpectedMins = CInt(TimesheetMins)
                             End If
 
                             ReportIt = False
