@@ -228,10 +228,10 @@ Partial Public Class frmRGAccruals
 
                     asAtDate = dtAsAt.Value
 
-                    ' Precedence for the as-at date: termination date, then last processed
-                    ' timesheet, then the picked date. Both overrides add a day. For example, a
-                    ' last timesheet ending on the 14th gives the 15th, so adjustments dated the
-                    ' 14th pass the "< asAtDate" test below.
+                    ' Precedence for the as-at date: termination date when it comes earlier, then
+                    ' last processed timesheet, then the picked date. Both overrides add a day. For
+                    ' example, a last timesheet ending on the 14th gives the 15th, so adjustments
+                    ' dated the 14th pass the "< asAtDate" test below.
                     If chkShowAsAtLastTimeSheet.Checked Then
                         dtTempDate = accr.EndDateOfLastTSProcessed.Date
                         asAtDate = dtTempDate.AddDays(1)
@@ -239,7 +239,9 @@ Partial Public Class frmRGAccruals
 
                     If staffListItem.TerminationDate.Set Then
                         dtTerminated = staffListItem.TerminationDate.Value
-                        asAtDate = dtTerminated.AddDays(1)
+                        If dtTerminated.AddDays(1) < asAtDate Then
+                            asAtDate = dtTerminated.AddDays(1)
+                        End If
                     End If
 
                     accrualIndex = -1
