@@ -72,9 +72,11 @@ Partial Public Class frmRGBOOTReport
                         End If
 
                         If WorkerList = "" Then WorkerList = TSH.StaffCode
-                        Dim DetStaff As Boolean = DetStaffDic.ContainsKey(StaffCode)
+                        Dim DetKey As String = StaffCode
+                        If Not Loc = -1 AndAlso TS.Staff(Loc).Mongo_Id <> 0 Then DetKey = TS.Staff(Loc).Mongo_Id
+                        Dim DetStaff As Boolean = DetStaffDic.ContainsKey(DetKey)
                         Dim SI As New StaffListItem
-                        If DetStaff Then SI = DetStaffDic.Item(StaffCode)
+                        If DetStaff Then SI = DetStaffDic.Item(DetKey)
                         LnObj = True
                         Dim ObjStaffFound As Boolean = False
                         ' A shift is kept only when SelStaffDic has an entry for
@@ -250,7 +252,7 @@ Partial Public Class frmRGBOOTReport
         ' the day-month-year order is fixed.
         FromDate = DateFrom.ToString("dd/MM/yyyy")
         ToDate = SrPeriodSel.dtpEnd.Value.ToString("dd/MM/yyyy")
-        MyCaption &= " (For " & FromDate & " To " & ToDate
+        MyCaption &= " (For " & FromDate & " To " & ToDate & ")"
         ReportTitle = MyCaption
     End Sub
 
