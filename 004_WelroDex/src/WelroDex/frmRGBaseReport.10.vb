@@ -25,9 +25,9 @@ Partial Public Class frmRGBaseReport
 
             With fg
 
-                'Clear the rows and set the number of columns
+                'Clear the rows and, unless presets are kept, the non-fixed columns
                 .Rows.Count = .Rows.Fixed
-                .Cols.Count = dsCode.Columns.Count + 1
+                If Not keepPresets Then .Cols.Count = .Cols.Fixed
 
                 'Set column names and captions
                 For cI = 0 To dsCode.Columns.Count - 1
