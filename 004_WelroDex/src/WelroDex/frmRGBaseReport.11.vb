@@ -130,7 +130,6 @@ Partial Public Class frmRGBaseReport
             AddHandler ReportGroup.ShowGridCounts, AddressOf ShowGridCounts2
             ShowGridCounts(Nothing, Nothing)
 
-            RaiseEvent GridLoaded(ReportGrid, Nothing)
             GroupGrid = Nothing
         Catch ex As Exception
             ' Errors are only reported, so redraw, cursor and controls are still restored below.
