@@ -174,9 +174,11 @@ Partial Public Class frmRGBaseReport
             _moStrings(16777266)
         }
 
+        Dim _boolSupressCharts As Boolean = False
+
         Try
 
-            Dim _boolSupressCharts As Boolean = ReportGroup.FilterRow
+            _boolSupressCharts = ReportGroup.FilterRow
 
             If _boolSupressCharts Then
 
@@ -216,6 +218,8 @@ Partial Public Class frmRGBaseReport
             End If
 
         Catch oErr As Exception
+
+            If _boolSupressCharts Then ReportGrid.Rows(1).Visible = True
 
             MessageBoxCompat.ShowMessage(Me, oErr.Message, MsgBoxStyle.OkOnly, Nothing)
 
