@@ -30,12 +30,12 @@ Partial Public Class frmRGBaseReport
             ' call. The view colours are put back after the Try block, so the grid returns to its
             ' screen look even when printing fails.
             Call New clGridPrint(ReportGrid, Me.Text, lblReportId.Text, _reportInfo.Landscape, False, GridActions.PageBreaksColNames, _comodFiles.Colours.Standard.AlternateRowBackColour, 1, Integer.MaxValue, _reportInfo.ShrinkToFit, _reportInfo.ColsToRepeatonOverflow).Print()
-            If filterRowShown Then
-                ReportGrid.Rows(1).Visible = True
-            End If
         Catch ex As Exception
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
+        If filterRowShown Then
+            ReportGrid.Rows(1).Visible = True
+        End If
 
         ' This runs outside the Try on purpose, so it also runs after a printing error has been
         ' shown.
@@ -57,7 +57,7 @@ Partial Public Class frmRGBaseReport
         ' Index 0 never counts as an existing report. Answering No to the overwrite question falls
         ' through to the prompt for a new name.
         If cmbCustomReports.SelectedIndex > 0 Then
-            Dim question As String = StringResources2.StringTable.GetMessageText(546706) & cmbCustomReports.SelectedText
+            Dim question As String = StringResources2.StringTable.GetMessageText(546706) & cmbCustomReports.Text
             If MessageDialogs.MessageBoxCompat.ShowMessage(Me, question, MsgBoxStyle.YesNo, Nothing) = DialogResult.Yes Then
                 reportName = CStr(cmbCustomReports.SelectedValue)
             Else
