@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports C1.Win.C1FlexGrid
 
 Namespace WelroDex
@@ -70,11 +71,12 @@ Partial Public Class frmRGBaseReport
         ReportGroup.PrivateColumnNames = z.PrivateColumns
 
         For j As Long = 0 To z.PrivateColumns.Count - 1
-            groups = groups.Replace(z.PrivateColumns.Values(CInt(j)).ColName, "")
+            Dim privateName As String = z.PrivateColumns.Values(CInt(j)).ColName
+            groups = String.Join(",", groups.Split(","c).Select(Function(s) s.Trim()).Where(Function(s) s <> "" AndAlso s <> privateName))
         Next
 
-        ' Tidies the list once private names are removed, e.g. "Name, Site" with Site private
-        ' becomes "Name, ", then "Name," and finally "Name".
+        ' Tidies the list once private names are removed, e.g. "Name, Site" becomes
+        ' "Name,Site".
         groups = groups.Replace(", ", ",").Trim()
 
         If groups.EndsWith(",") Then
@@ -103,6 +105,7 @@ Partial Public Class frmRGBaseReport
 
             For k As Integer = 0 To noGroupCols
                 If Not lstProcessedGroupCols.Contains(z.GroupColumnOrder(k)) Then
+                    lstProcessedGroupCols.Add(z.GroupColumnOrder(k))
                     reportGroups = reportGroups & z.GroupColumnOrder(k) & ","
                     Dim groupCol As Integer = ReportGrid.Cols.IndexOf(z.GroupColumnOrder(k))
                     If groupCol >= 0 Then
