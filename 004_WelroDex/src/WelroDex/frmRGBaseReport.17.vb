@@ -241,10 +241,9 @@ Partial Public Class frmRGBaseReport
                             End If
                         Next
                         FinalData = FinalData & LineData
+                        ' The line break is added only for shown rows, so hidden rows give no line.
+                        FinalData &= StringTable.StringTable.GetMessageText(4824)
                     End If
-                    ' The line break is added for every non-fixed row, shown or not, so each
-                    ' hidden row gives an empty line.
-                    FinalData &= StringTable.StringTable.GetMessageText(4824)
                 Next
                 ' The header is put in front only after the body is fully built.
                 FinalData = thisheader & FinalData
@@ -257,6 +256,11 @@ Partial Public Class frmRGBaseReport
                     End If
                 Catch ex As Exception
                     MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message & StringTable.StringTable.GetMessageText(547830), MsgBoxStyle.OkOnly, Nothing)
+                    ReportGroup.FilterRow = FilterRowWas
+                    For i = 0 To UnitGroup.Count - 1
+                        ReportGrid.Styles(UnitGroup(i)).BackColor = Color.FromArgb(_comodFiles.Colours.Standard.ReportGenViewTotalBackColor)
+                        ReportGrid.Styles(UnitGroup(i)).ForeColor = Color.FromArgb(_comodFiles.Colours.Standard.ReportGenViewTotalTextColor)
+                    Next
                     Exit Sub
                 End Try
 
