@@ -25,6 +25,7 @@ Partial Public Class frmRGBaseReport
                 ' an already-bottom option records nothing.
                 Customised(a, FlexGroupControl.eCustomisationAction.GroupChange)
             End If
+            ShowTotalsAtTop = False
             ReportGrid.SubtotalPosition = SubtotalPositionEnum.BelowData
             _ReportGroup._dirty = True
             CType(_ReportGroup, FlexGroupControl).UpdateGroups()
@@ -107,9 +108,9 @@ Partial Public Class frmRGBaseReport
             sc = Math.Max(R1.c1, R1.c2)
             Try
                 handling = sr - r
-                handling = CSng(ReportGrid.Aggregate(AggregateEnum.Count, r, sc, sr, sc, CType(57, AggregateFlags)))
-                Sum = CSng(ReportGrid.Aggregate(AggregateEnum.Sum, r, sc, sr, sc, CType(57, AggregateFlags)))
-                Avg = CSng(ReportGrid.Aggregate(AggregateEnum.Average, r, sc, sr, sc, CType(57, AggregateFlags)))
+                handling = CSng(ReportGrid.Aggregate(AggregateEnum.Count, r, c, sr, sc, CType(57, AggregateFlags)))
+                Sum = CSng(ReportGrid.Aggregate(AggregateEnum.Sum, r, c, sr, sc, CType(57, AggregateFlags)))
+                Avg = CSng(ReportGrid.Aggregate(AggregateEnum.Average, r, c, sr, sc, CType(57, AggregateFlags)))
                 lblavg.Text = Avg.ToString("0")
                 lblcount.Text = handling.ToString("0")
                 lblSum.Text = Sum.ToString("0")
