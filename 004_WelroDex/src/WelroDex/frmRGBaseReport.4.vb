@@ -217,7 +217,7 @@ Partial Public Class frmRGBaseReport
         LoadCustomReportID = CustomReport.CustomReportId
         ' Set before ReportID so the ReportID setter leaves this selection key in place.
         BaseReportId = CustomReport.BaseReportId
-        ReportID = CustomReportID
+        ReportID = CustomReport.CustomReportId
         ' Set explicitly, so a later ReportTitle does not replace it.
         BaseReportName = CustomReport.CustomReportName
 
@@ -299,7 +299,7 @@ Partial Public Class frmRGBaseReport
         End If
         ReportCrit = Utilities.Squote(ReportCrit)
 
-        LastRunQuery = "DELETE FROM tblUserLastRunSettings WHERE Name = " & QuotedName & " AND LoggedInUser = " & QuotedUser
+        LastRunQuery = "DELETE FROM tblUserLastRunSettings WHERE Name = " & QuotedName & " AND LoggedInUser = " & QuotedUserName
 
         ' Basically, if this is set the last run settings are deleted - not set
         If DeleteSavedSettings = False Then
