@@ -100,18 +100,19 @@ Partial Public Class frmRGBaseReport
         End While
 
         For Each s As String In GrpColumns
+            If s = "" Then Continue For
             GridActions.addColumn(s, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).GroupBy = True
         Next
 
         If ActionPerformed = FlexGroupControl.eCustomisationAction.SortOrder Then
             Dim col As C1.Win.C1FlexGrid.Column
             If TypeOf sender Is C1.Win.C1FlexGrid.C1FlexGrid Then
-                Dim index As Integer = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).RowSel
+                Dim index As Integer = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).ColSel
                 ' With no selection, nothing is recorded for the sort.
                 If index < 0 Then Exit Sub
                 col = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Cols(index)
             Else
-                col = ReportGrid.Cols(ReportGrid.RowSel)
+                col = ReportGrid.Cols(ReportGrid.ColSel)
             End If
             Dim ColName As String
             ColName = col.Name
@@ -121,7 +122,7 @@ Partial Public Class frmRGBaseReport
         ElseIf ActionPerformed = FlexGroupControl.eCustomisationAction.ColumnMoved Then
             Dim c As C1.Win.C1FlexGrid.Column
             If TypeOf sender Is C1.Win.C1FlexGrid.C1FlexGrid Then
-                Dim index As Integer = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).RowSel
+                Dim index As Integer = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).ColSel
                 If index < 0 Then Exit Sub
                 c = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Cols(index)
             Else
