@@ -71,10 +71,11 @@ Partial Public Class frmRGBaseReport
                 GridCols.AllowFiltering = True
                 'Auto-size each group column that exists in the grid.
                 For x As Integer = 0 To _ReportGroup.Groups.Split(","c).Length - 1
-                    If GridCols.Cols.IndexOf(_ReportGroup.Groups.Split(","c)(x)) >= 0 Then
-                        Dim colwidth As Integer = GridCols.Cols(x).Width
+                    Dim colidx As Integer = GridCols.Cols.IndexOf(_ReportGroup.Groups.Split(","c)(x))
+                    If colidx >= 0 Then
+                        Dim colwidth As Integer = GridCols.Cols(colidx).Width
                         starsize = starsize + colwidth
-                        GridCols.AutoSizeCol(x)
+                        GridCols.AutoSizeCol(colidx)
                     End If
                 Next
                 ' Skipped when the grid has too few columns to reach starcol.
