@@ -238,6 +238,10 @@ Partial Public Class frmRGBaseReport
 
                     Next
 
+                    If AtPosition >= tplist.Count Then
+                        C1TabControl.TabPages.Add(newTp)
+                    End If
+
                 End If
 
             End If
