@@ -53,7 +53,17 @@ Partial Public Class frmRGBaseReport
             End If
         Next
 
+        Dim oldControls(SST.TabPage.Controls.Count - 1) As Control
+        SST.TabPage.Controls.CopyTo(oldControls, 0)
+
         _reportInfo.WizardSteps(StepIndex).TabPage.Controls.Clear()
+
+        For Each oldControl As Control In oldControls
+            If oldControl IsNot Nothing AndAlso oldControl.GetType() Is GetType(Panel) Then
+                oldControl.Controls.Clear()
+                oldControl.Dispose()
+            End If
+        Next
 
         ' Only collectors that are forms get a panel on the page; any other collector stays in the
         ' list without a visible control.
