@@ -55,7 +55,7 @@ Partial Public Class frmRGClockOnDeptandRole
         End If
         StartTime = startdate.ToString("dd/MM/yyyy") & " " & StartTime
 
-        If TotalMins <> 0 OrElse StartTime <> "0:00" Then
+        If TotalMins <> 0 OrElse StartTime <> startdate.ToString("dd/MM/yyyy") & " 0:00" Then
             drow("StartTime") = StartTime
         End If
 
@@ -67,7 +67,7 @@ Partial Public Class frmRGClockOnDeptandRole
         End If
         EndTime = enddate.ToString("dd/MM/yyyy") & " " & EndTime
 
-        If TotalMins <> 0 OrElse EndTime <> "0:00" Then
+        If TotalMins <> 0 OrElse EndTime <> enddate.ToString("dd/MM/yyyy") & " 0:00" Then
             drow("EndTime") = EndTime
         End If
 
