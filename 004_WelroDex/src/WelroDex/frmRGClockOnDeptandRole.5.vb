@@ -78,8 +78,8 @@ Partial Public Class frmRGClockOnDeptandRole
 
             For dayCount = 0 To MaxDays
 
-                ' Both ends are inclusive, measured against the end that was moved forward a day.
-                If ThisRoster.StartDate.AddDays(dayCount) >= StartDate And ThisRoster.StartDate.AddDays(dayCount) <= EndDate Then
+                ' The start is inclusive; the end, moved forward a day, is exclusive.
+                If ThisRoster.StartDate.AddDays(dayCount) >= StartDate And ThisRoster.StartDate.AddDays(dayCount) < EndDate Then
 
                     ThisDay = ThisRoster.Days.Items(ThisRoster.StartDate.AddDays(dayCount))
 
