@@ -245,7 +245,7 @@ Namespace WelroDex
                             ' read above.
                             hours = CInt(DateDiff(DateInterval.Minute, ThisSplit.StartTime, ThisSplit.EndTime))
 
-                            AddLeaveRow(SiteCode, StaffCode, stname, SiteName, KeyDept, CDate(ShiftDate), StartTime1, EndTime1, KeyRole, hours)
+                            AddLeaveRow(SiteCode, StaffCode, stname, SiteName, KeyDept, Date.ParseExact(ShiftDate, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), StartTime1, EndTime1, KeyRole, hours)
                         Next
                     End If
                 End If
