@@ -62,6 +62,7 @@ Partial Public Class frmRGClockOnDeptandRole
                 Call LoadLeaveRolesForSites()
             End If
         Catch ex As Exception
+            Throw
         End Try
 
         l_staff = SRStaffSel.SelectedStaff
