@@ -656,7 +656,7 @@ Public Class frmRGClockTimes
                                                         Else
                                                             MobileCoord = StringTable.StringTable.GetMessageText(17368) & (ClockOut.GPSxTimes100000 / 100000).ToString("0.00000") & ", " & (ClockOut.GPSyTimes100000 / 100000).ToString("0.00000")
 
-                                                            If ClockOut.GPSxTimes100000 <> 0 And ClockOut.GPSyTimes100000 <> 0 Then
+                                                            If ClockOut.GPSxTimes100000 <> 0 And ClockOut.GPSyTimes100000 <> 0 And chkDecodeGPS.Checked Then
                                                                 ClockoutGps2 = CompilerShims.RosterHelpers.FormatValuePair(CSng(ClockOut.GPSxTimes100000 / 100000), CSng(ClockOut.GPSyTimes100000 / 100000))
                                                                 If ClockoutGps2 <> "" Then
                                                                     ClockoutDesc = StringTable.StringTable.GetMessageText(556598) & ClockoutGps2
