@@ -11,10 +11,12 @@ Public Class frmRGDateRangeCollector
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        pnlButtons.Visible = False
-        ' Hiding the docked panel leaves its space empty, so the form shrinks by the panel's 49
-        ' pixels.
-        Me.Height = Me.Height - pnlButtons.Height
+        If Not EnableButtons Then
+            pnlButtons.Visible = False
+            ' Hiding the docked panel leaves its space empty, so the form shrinks by the panel's 49
+            ' pixels.
+            Me.Height = Me.Height - pnlButtons.Height
+        End If
 
     End Sub
 
