@@ -242,7 +242,7 @@ Public Class frmRGDateRangeOrPeriodSelection
                             tmpAccess = _comodMain.Clone(_comodFiles.Access)
 
                             If cmbYear.Text = "" Then Year = Now.Year.ToString Else Year = cmbYear.Text
-                            Filter = String.Concat("Year = ", Year)
+                            Filter = New DateTime(CInt(Year), 1, 1).ToString()
 
                             For Each stSiteName In SiteList.Keys
                                 afSiteFilesAcc = RosterHelpers.GetSiteFiles(Me.ParentForm, stSiteName, _locgarvidex, tmpAccess)
