@@ -154,6 +154,8 @@ Public Class frmRGDeptListSelection
             ' value.
             If Not allRowCash Then
                 .Cols("MYOBJob").Visible = False
+            Else
+                .Cols("MYOBJob").Visible = True
             End If
             .Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, 1)
         End With
