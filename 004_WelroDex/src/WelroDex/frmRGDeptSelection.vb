@@ -269,7 +269,7 @@ Partial Public Class frmRGDeptSelection
 
     Private Sub txtfilter_TextChanged(ByVal sender As Object, _
           ByVal e As System.EventArgs) Handles txtfilter.TextChanged
-        btnClear.Visible = False
+        btnClear.Visible = (txtfilter.Text <> "")
 
         ' Restarting the timer delays GridSelectionChanged until 500 ms after the last keystroke,
         ' while filtering happens at once.
