@@ -275,8 +275,8 @@ Public Class frmRGDismissedNotificationsReport
 
 
     ''' <summary>
-    ''' The site and option lists arrive as quoted items joined by commas and are wrapped in one
-    ''' more pair of quotes here. The dates are quoted here.
+    ''' The site and option lists arrive as quoted items joined by commas; their quotes are
+    ''' doubled and they are wrapped in one more pair of quotes here. The dates are quoted here.
     ''' </summary>
     Public Function GetReportFromSportal(ByVal strSiteList As String, ByVal strOptions As String, ByVal strFromDate As String, ByVal strToDate As String) As DataTable
 
@@ -301,9 +301,9 @@ vbNewLine +
 vbNewLine +
 " " +
 vbNewLine +
-"set @lsSites = '" & strSiteList & "'" +
+"set @lsSites = " & GetUtils.Squote(GetUtils.EscapeSql(strSiteList)) & "" +
 vbNewLine +
-"set @lsOptions = '" & strOptions & "'" +
+"set @lsOptions = " & GetUtils.Squote(GetUtils.EscapeSql(strOptions)) & "" +
 vbNewLine +
 "set @strFromDate = " & GetUtils.Squote(strFromDate) & "" +
 vbNewLine +
