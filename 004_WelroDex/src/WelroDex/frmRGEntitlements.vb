@@ -128,7 +128,7 @@ Partial Public Class clsFormWrappers
                     Dim GridRow As Integer
                     For GridRow = 0 To .Rows.Count - 1
                         ' Node rows keep their own style.
-                        If Not .Rows(GridRow).IsNode Then
+                        If Colindex >= 0 AndAlso Not .Rows(GridRow).IsNode Then
                             .SetCellStyle(GridRow, Colindex, .Styles("ColumnCentered"))
                         End If
                     Next
