@@ -123,6 +123,7 @@ Partial Public Class frmRGExceptions
             End If
 
         Catch ex As Exception
+            Throw
 
         End Try
 
