@@ -285,11 +285,11 @@ Partial Public Class frmRGExceptions
                                         deptName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(staff, code, _comodFiles.GarviDex)
                                         ' The rate is zero unless dollars are included, so dollar
                                         ' columns derived from it stay zero. Staff hidden on
-                                        ' reports still get a rostered row here, but with a zero
-                                        ' rate.
+                                        ' reports are left out of the rostered rows, as they are
+                                        ' from the clock and paid rows.
                                         baseRate = staff.BaseHourlyRate * If(includeDollars, 1, 0)
                                         If staff.HideOnReports Then
-                                            baseRate = 0
+                                            Continue For
                                         End If
                                         thisShift = shift
                                         If chkIgnoreLeave.Checked AndAlso GroupMembers.ContainsKey(code) Then
@@ -407,6 +407,7 @@ Partial Public Class frmRGExceptions
                                                 If thisClockTime.IsClockIn Then
                                                     clockText = clockText & thisClockTime.Time.ToString(StringTable.StringTable.GetMessageText(63456)).ToLower()
                                                     clockRole = thisClockTime.ClockedIntoRole
+                                                    clockDeptRole = ""
                                                     If chkShowDepts.Checked Then
                                                         If thisClockTime.Department <> "" Then
                                                             clockDeptRole = thisClockTime.Department
@@ -785,10 +786,12 @@ Partial Public Class frmRGExceptions
                 rowFilter = LookupString(562642)
             End If
             LRRS = ResultTable.Select(rowFilter, sortOrder)
-            ' CopyToDataTable throws on an empty sequence. When no row passes the filter, the
-            ' table is left as it was, unfiltered and unsorted.
+            ' CopyToDataTable throws on an empty sequence. When no row passes the filter, an
+            ' empty copy of the table's columns is used instead.
             If LRRS.Length > 0 Then
                 ResultTable = LRRS.CopyToDataTable()
+            Else
+                ResultTable = ResultTable.Clone()
             End If
         End If
 
