@@ -74,6 +74,8 @@ Partial Public Class frmRGExcessiveLeave
         coms = Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
         acc = CType(Clone(_comodFiles.Access), clAccess)
 
+        _leaveRoles.Clear()
+
         For L = 0 To _siteSelection(False) - 1
             sLink = _siteSelection.SelectedSitesList(True).Keys(L)
 
