@@ -150,6 +150,9 @@ Partial Public Class frmRGExcessiveLeave : Inherits frmRGBaseReport
       _ReportGroup.FilterRow = True
 
     Catch ex As Exception
+      RosterHelpers.UnlockForm(Nothing, user, True, False)
+      _comodFiles.GarviDex = oldLoch
+      _comodFiles.Access = oldAccess
       Throw ex
     End Try
 
@@ -174,8 +177,8 @@ Partial Public Class frmRGExcessiveLeave : Inherits frmRGBaseReport
       p = _dateUtils.EOMDate(UseDate)
     ElseIf rdYear.Checked Then
       ' Year roll-up uses 30 June of the leave date's own calendar year, e.g. 3/03/2021 gives
-      ' 30/06/2021. The string is parsed using the current culture's date order.
-      p = CDate("30/06/" & UseDate.Year.ToString)
+      ' 30/06/2021. The date is built directly, whatever the current culture's date order.
+      p = New Date(UseDate.Year, 6, 30)
     Else
       ' With no roll-up option chosen, the leave date is kept as is.
       p = UseDate
