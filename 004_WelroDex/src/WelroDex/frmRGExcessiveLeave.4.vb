@@ -117,6 +117,8 @@ Partial Public Class frmRGExcessiveLeave
                             ' key's roster period produce rows.
                             If thisendrosterdate.ToString("d/M/yy") = thisPeriod Then
                                 Dim thissplitlic As Boolean = False
+                                Dim roleFirst As clPeriod = Nothing
+                                Dim roleLast As clPeriod = Nothing
                                 For Each splt As clLeave.clSplit In LeaveEntry.Splits
                                     Dim spltRole As String = splt.Role.Trim()
                                     Dim spltStart As New TimeSpan(splt.Span.StartTime.Hour, splt.Span.StartTime.Minute, 0)
@@ -124,12 +126,13 @@ Partial Public Class frmRGExcessiveLeave
                                     Dim length As TimeSpan = spltEnd - spltStart
                                     Dim dblLength As Double = length.TotalMinutes
                                     If spltRole = thisRole Then
+                                        If Not thissplitlic Then roleFirst = splt.Span
+                                        roleLast = splt.Span
                                         thissplitlic = True
+                                        ' Only splits of thisRole are added, so the per-day hours
+                                        ' exclude other selected roles.
+                                        totalMins = CSng(totalMins + dblLength)
                                     End If
-                                    ' This adds up every split of the day, not just those of
-                                    ' thisRole. The per-day hours can therefore include other
-                                    ' selected roles.
-                                    totalMins = CSng(totalMins + dblLength)
                                     If chkShowShifts.Checked Then
                                         If spltRole = thisRole Then
                                             AddRow(ThisSite.SiteName(), staffName, thisPerson.PayGroup, thisThisDept, Trim(thisRole), thisPayGroup, units, thisPeriod, thisdate, spltStart, spltEnd, dblLength / 60, thisStaffCode, ThisSite.SiteCode)
@@ -139,12 +142,12 @@ Partial Public Class frmRGExcessiveLeave
                                 ' A per-day row is written only if the day has at least one split
                                 ' of thisRole.
                                 If Not chkShowShifts.Checked And thissplitlic Then
-                                    ' The start comes from the first split and the finish from the
-                                    ' last. With splits 9:00-12:00 and 13:00-17:00, the row shows
+                                    ' The start comes from the first split of thisRole and the finish
+                                    ' from its last. With splits 9:00-12:00 and 13:00-17:00, the row shows
                                     ' 9:00-17:00 but 7 hours, because the hours come from
                                     ' totalMins.
-                                    Dim firstSplit As clPeriod = LeaveEntry.Splits(0).Span
-                                    Dim lastSplit As clPeriod = LeaveEntry.Splits(LeaveEntry.Splits.Count - 1).Span
+                                    Dim firstSplit As clPeriod = roleFirst
+                                    Dim lastSplit As clPeriod = roleLast
                                     Dim startTime As TimeSpan = New TimeSpan(firstSplit.StartTime.Hour, firstSplit.StartTime.Minute, 0)
                                     Dim finishTime As TimeSpan = New TimeSpan(lastSplit.EndTime.Hour, lastSplit.EndTime.Minute, 0)
                                     AddRow(ThisSite.SiteName(), staffName, thisPerson.PayGroup, thisThisDept, Trim(thisRole), thisPayGroup, units, thisPeriod, thisdate, startTime, finishTime, totalMins / 60, thisStaffCode, ThisSite.SiteCode)
