@@ -199,6 +199,7 @@ Namespace WelroDex
                                         EndTime = New TimeSpan(CInt(SplitObject.EndTime.Hour), CInt(SplitObject.EndTime.Minute), 0)
 
                                         Duration = EndTime - StartTime
+                                        If Duration < TimeSpan.Zero Then Duration = Duration.Add(TimeSpan.FromDays(1))
 
                                         ' This value is in minutes and is divided by 60 when a row
                                         ' is added. For example, 09:00 to 17:30 gives 510, which
