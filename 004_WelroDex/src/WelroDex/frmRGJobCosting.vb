@@ -392,6 +392,7 @@ Public Class frmRGJobCosting
                                                                         End Function, True)
                 Helpers2.SkinModule.SkinFormAndFitScreen(CheckingProgress, True)
                 CheckingProgress.ShowDialog()
+                CheckingProgress.Dispose()
                 Call EnableMe(True)
             End If
             If SrRoles.UpdateNeeded Then
@@ -402,6 +403,7 @@ Public Class frmRGJobCosting
                                                                         End Function, True)
                 Helpers2.SkinModule.SkinFormAndFitScreen(CheckingProgress, True)
                 CheckingProgress.ShowDialog()
+                CheckingProgress.Dispose()
                 Call EnableMe(True)
             End If
         End If
@@ -644,52 +646,55 @@ Public Class frmRGJobCosting
         Dim originalGarviDex = _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
         Dim originalaccess = _comodMain.Clone(_comodFiles.Access)
 
-        For siteCount As Integer = 0 To sites.Count - 1
-            Dim siteIndex As String = sites(siteCount)
-            Dim WLRequestsAPI As clsSiteFiles = CompilerShims.RosterHelpers.GetSiteFiles(Me, siteIndex, originalGarviDex, originalaccess)
+        Try
+            For siteCount As Integer = 0 To sites.Count - 1
+                Dim siteIndex As String = sites(siteCount)
+                Dim WLRequestsAPI As clsSiteFiles = CompilerShims.RosterHelpers.GetSiteFiles(Me, siteIndex, originalGarviDex, originalaccess)
 
-            ' A repeated site key reuses its entry, so the later pass overwrites the earlier data.
-            If Not siteData.ContainsKey(siteIndex) Then
-                siteData.Add(siteIndex, New clRGJobCosting.JobCostingSiteRelatedData)
-            End If
-            siteData(siteIndex).siteTimesheets = WLRequestsAPI.Site_ListOfTimeSheets(Me, CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date, CType(Me, frmRGJobCosting).SrPeriodSel.dtpEnd.Value.Date, False, False, CType(Me, frmRGJobCosting).chkIncludeIncompleteTS.Checked)
-
-            ' In timesheet mode the roster window starts at the later of the report start and 14
-            ' days before now. Example: run on day 20 with a start of day 1, it starts on day 6;
-            ' with a start of day 10, it starts on day 10. In roster mode it is the report start.
-            Dim rosterStartDate As Date = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date
-            If CType(Me, frmRGJobCosting).Viewmode = frmRGJobCosting.eViewMode.Timesheet Then
-                rosterStartDate = Now.AddDays(-14)
-                If System.DateTime.Compare(CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date, rosterStartDate) > 0 Then
-                    rosterStartDate = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date
+                ' A repeated site key reuses its entry, so the later pass overwrites the earlier data.
+                If Not siteData.ContainsKey(siteIndex) Then
+                    siteData.Add(siteIndex, New clRGJobCosting.JobCostingSiteRelatedData)
                 End If
-            End If
-            siteData(siteIndex).siteRosters = WLRequestsAPI.Site_ListOfRosters(CType(Me, Form), rosterStartDate, CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date)
-            siteData(siteIndex).sitePayGroups = WLRequestsAPI.Site_PayGroups(Me)
-            siteData(siteIndex).customisedAwards = WLRequestsAPI.Site_CustomisedAward(Me)
-            siteData(siteIndex).siteStaffList = WLRequestsAPI.Site_Stafflist
-            siteData(siteIndex).siteUserSettings = WLRequestsAPI.Site_UserSettings
-            siteData(siteIndex).siteDepartments = WLRequestsAPI.Site_Departments(False)
-            siteData(siteIndex).restrictDepartments = WLRequestsAPI.RestrictDepartments
-            siteData(siteIndex).allDepartmentsAccessible = WLRequestsAPI.AllDepartmentsAccessible
-            siteData(siteIndex).siteBridaToAPIUse = WLRequestsAPI.BridaToAPIObj
-            siteData(siteIndex).siteNames = WLRequestsAPI.SiteName
-            siteData(siteIndex).siteGarvidex = WLRequestsAPI.Site_GarviDex
-            siteData(siteIndex).sitePayDetails = WLRequestsAPI.Site_PayDetails
-            siteData(siteIndex).siteLocalHolidays = WLRequestsAPI.Site_LocHols
-            siteData(siteIndex).sitePublicHolidays = WLRequestsAPI.Site_PubHols
-            siteData(siteIndex).accessibleDepartments = WLRequestsAPI.AccessibleDepartments
-            siteData(siteIndex).canSeeFinancials = _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS)
-            siteData(siteIndex).canSeeAdminFinancials = _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)
-        Next siteCount
+                siteData(siteIndex).siteTimesheets = WLRequestsAPI.Site_ListOfTimeSheets(Me, CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date, CType(Me, frmRGJobCosting).SrPeriodSel.dtpEnd.Value.Date, False, False, CType(Me, frmRGJobCosting).chkIncludeIncompleteTS.Checked)
 
-        ' Runs only after every site has loaded, and before the saved user and settings are
-        ' restored.
-        StartupHelpers.StartupTasks.RunStartupTask()
-        CompilerShims.RosterHelpers.UnlockForm(Nothing, originalUser, True, False)
+                ' In timesheet mode the roster window starts at the later of the report start and 14
+                ' days before now. Example: run on day 20 with a start of day 1, it starts on day 6;
+                ' with a start of day 10, it starts on day 10. In roster mode it is the report start.
+                Dim rosterStartDate As Date = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date
+                If CType(Me, frmRGJobCosting).Viewmode = frmRGJobCosting.eViewMode.Timesheet Then
+                    rosterStartDate = Now.AddDays(-14)
+                    If System.DateTime.Compare(CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date, rosterStartDate) > 0 Then
+                        rosterStartDate = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date
+                    End If
+                End If
+                siteData(siteIndex).siteRosters = WLRequestsAPI.Site_ListOfRosters(CType(Me, Form), rosterStartDate, CType(Me, frmRGJobCosting).SrPeriodSel.dtpEnd.Value.Date)
+                siteData(siteIndex).sitePayGroups = WLRequestsAPI.Site_PayGroups(Me)
+                siteData(siteIndex).customisedAwards = WLRequestsAPI.Site_CustomisedAward(Me)
+                siteData(siteIndex).siteStaffList = WLRequestsAPI.Site_Stafflist
+                siteData(siteIndex).siteUserSettings = WLRequestsAPI.Site_UserSettings
+                siteData(siteIndex).siteDepartments = WLRequestsAPI.Site_Departments(False)
+                siteData(siteIndex).restrictDepartments = WLRequestsAPI.RestrictDepartments
+                siteData(siteIndex).allDepartmentsAccessible = WLRequestsAPI.AllDepartmentsAccessible
+                siteData(siteIndex).siteBridaToAPIUse = WLRequestsAPI.BridaToAPIObj
+                siteData(siteIndex).siteNames = WLRequestsAPI.SiteName
+                siteData(siteIndex).siteGarvidex = WLRequestsAPI.Site_GarviDex
+                siteData(siteIndex).sitePayDetails = WLRequestsAPI.Site_PayDetails
+                siteData(siteIndex).siteLocalHolidays = WLRequestsAPI.Site_LocHols
+                siteData(siteIndex).sitePublicHolidays = WLRequestsAPI.Site_PubHols
+                siteData(siteIndex).accessibleDepartments = WLRequestsAPI.AccessibleDepartments
+                siteData(siteIndex).canSeeFinancials = _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS)
+                siteData(siteIndex).canSeeAdminFinancials = _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)
+            Next siteCount
 
-        _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(originalGarviDex)
-        _comodFiles.Access = _comodMain.Clone(originalaccess)
+            ' Runs only after every site has loaded, and before the saved user and settings are
+            ' restored.
+            StartupHelpers.StartupTasks.RunStartupTask()
+        Finally
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, originalUser, True, False)
+
+            _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(originalGarviDex)
+            _comodFiles.Access = _comodMain.Clone(originalaccess)
+        End Try
         Return siteData
     End Function
     ''' <summary>
