@@ -260,11 +260,11 @@ Public Class frmRGLSL
             TitleValuesChanged(Nothing, Nothing)
         Catch ex As Exception
             Throw ex
+        Finally
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, _P, True, False)
+            _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(Garvidex)
+            _comodFiles.Access = _comodMain.Clone(Acc)
         End Try
-
-        CompilerShims.RosterHelpers.UnlockForm(Nothing, _P, True, False)
-        _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(Garvidex)
-        _comodFiles.Access = _comodMain.Clone(Acc)
 
         Return mDatatable
 
