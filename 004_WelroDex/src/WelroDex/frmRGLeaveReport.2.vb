@@ -91,9 +91,8 @@ Partial Public Class frmRGLeaveReport
         Me.AddCollectorToStep(step3Index, _staffSelection, DockStyle.Fill)
 
         rdBookedLeave.Checked = True
-        ' Builds the first day of the current month as day-first text, which CDate reads in the
-        ' current culture's date order.
-        _dateRangeSelection.dtpStart.Value = CDate("01/" & Format(Now, "MM/yyyy"))
+        ' Builds the first day of the current month from its year and month, in any culture.
+        _dateRangeSelection.dtpStart.Value = New DateTime(Now.Year, Now.Month, 1)
         ' One month on, less a day, is the month's last day, e.g. 1 Feb gives 28 or 29 Feb.
         _dateRangeSelection.dtpEnd.Value = _dateRangeSelection.dtpStart.Value.AddMonths(1).AddDays(-1)
         ' LoadPeriods may show period selection, but the next line hides it again, so the screen
