@@ -97,8 +97,8 @@ Partial Public Class frmRGLeaveReport
 
         For Each nRoster In Osts
             For DayIdx As Integer = 0 To GetDayListCount(nRoster.Days) - 1
-                ' Only days within the start and extended end date are read.
-                If GetRosterStartDate(nRoster).AddDays(DayIdx) >= dt1 And GetRosterStartDate(nRoster).AddDays(DayIdx) <= dt2 Then
+                ' Only days from the start date up to, but not including, the extended end date are read.
+                If GetRosterStartDate(nRoster).AddDays(DayIdx) >= dt1 And GetRosterStartDate(nRoster).AddDays(DayIdx) < dt2 Then
                     ThisDay = nRoster.Days.Items(GetRosterStartDate(nRoster).AddDays(DayIdx))
                     For ShiftIdx As Integer = GetShiftListCount(ThisDay.Shifts) - 1 To 0 Step -1
                         For SplitIdx As Integer = 0 To GetSplitListCount(ThisDay.Shifts(ShiftIdx).Splits) - 1
