@@ -235,8 +235,8 @@ Public Class frmRGLeaveRequestReport
             strOptions = GetOptions()
 
             ' The dates are sent as text in month/day/year order.
-            SDate = Format(StartDate, "MM/dd/yyyy")
-            EDate = Format(EndDate, "MM/dd/yyyy")
+            SDate = StartDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+            EDate = EndDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
             _dt = GetReportFromSportal(strSites, strOptions, SDate, EDate)
 
