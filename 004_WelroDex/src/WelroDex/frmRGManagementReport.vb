@@ -652,6 +652,12 @@ Public Class frmRGManagementReport
 
         Catch ex As Exception
 
+            _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(clsGarviDex)
+            _comodFiles.Access = _comodMain.Clone(clsAccess)
+            _comodFiles.Groups = _comodMain.Clone(Of clGroups)(clsGroups)
+            _comodFiles.StaffAPI = staffListOrig
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, sCurrentUser, True, False)
+
             Throw ex
         End Try
 
@@ -1232,7 +1238,7 @@ Public Class frmRGManagementReport
         ' Each 7-day block of the roster becomes its own week section. rCount is the block's day
         ' offset from the timesheet start, so a fortnight gives 0 and 7. Days outside
         ' dDate1..dDate2 get no data below, so a partly covered week fills fewer day columns.
-        For rCount = 0 To RosterClass.Days.Count - 1 Step 7
+        For rCount = 0 To If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6) Step 7
 
             RosterTotals = 0
             RosterTotalsHours = 0
@@ -1340,7 +1346,7 @@ Public Class frmRGManagementReport
                                     ' split's end, so a gap between splits is not shown.
                                     sShiftSpan = longPrintedSplits(0).Span.StartTime.ToString() & StringTable.StringTable.GetMessageText(25248) & longPrintedSplits(longPrintedSplits.Count - 1).Span.EndTime.ToString()
 
-                                    If Me.chkShowShiftCost.Checked = True Then
+                                    If Me.chkShowShiftCost.Checked = True AndAlso _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) Then
 
                                         Dim lngWage1 As Single
 
@@ -1356,7 +1362,7 @@ Public Class frmRGManagementReport
                                             lngWage1 = modAPIShift.TotalWage(Timesheet.Days(dCurrDate).Shifts(shiftIndex), lstDepts, Timesheet.PayGroups.Columns, SiteCustomisedAward, True)
                                         End If
 
-                                        sShiftSpan &= If(lngWage1 = 0, "", "  Total $" & Format(lngWage1, "#,##0.00") & ")")
+                                        sShiftSpan &= If(lngWage1 = 0, "", "  (Total $" & Format(lngWage1, "#,##0.00") & ")")
                                     End If
                                 End If
 
