@@ -55,7 +55,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         ' of the source chosen above.
         If GetCheckBoxChecked(chkIncludeIncompleteTS) Then
             DateRangeOrPeriodSelection(False) = frmRGDateRangeOrPeriodSelection.ePeriodSource.Submitted
-        ElseIf Not GetCheckBoxChecked(GetIncludeIncompleteTSCheck(Me)) Then
+        ElseIf Not GetCheckBoxChecked(GetIncludeIncompleteTSCheck(Me)) AndAlso mViewMode <> eViewMode.BudgetSummary Then
             DateRangeOrPeriodSelection(False) = frmRGDateRangeOrPeriodSelection.ePeriodSource.Timesheet
         End If
 
