@@ -112,9 +112,9 @@ Partial Public Class frmRGMultiSiteTimeSheet
                             If Not IsDBNull(ReportGrid(RowNo, Col)) Then
                                 CellValue = ReportGrid(RowNo, Col)
                                 If CellValue IsNot Nothing Then
-                                    ' A cell counts as blank only when its text is "0"; any other
-                                    ' non-null value marks the column as used.
-                                    If Not (CellValue.ToString = "0" AndAlso (String.IsNullOrEmpty(CStr(ReportGrid(RowNo, Col))) OrElse CellValue.ToString = "0")) Then
+                                    ' A cell counts as blank only when its text is "0" or empty; any
+                                    ' other non-null value marks the column as used.
+                                    If Not (CellValue.ToString = "0" OrElse String.IsNullOrEmpty(CellValue.ToString)) Then
                                         IsBlank = False
                                     End If
                                     If MatchDefault Then
