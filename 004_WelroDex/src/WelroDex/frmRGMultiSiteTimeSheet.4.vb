@@ -72,14 +72,14 @@ Partial Public Class frmRGMultiSiteTimeSheet
         If chkRequiredLevel.Checked Then ReportTable.Columns.Add("Required Level")
 
         If cbxNewPage.Checked And Me.PrintingCheatSheet = False Then
-            ReportTable.Columns.Add("Shift", GetType(String))
+            If Not ReportTable.Columns.Contains("Shift") Then ReportTable.Columns.Add("Shift", GetType(String))
             ReportTable.Columns.Add(sWorkDate, GetType(String))
             ReportTable.Columns.Add("Start Time", GetType(String))
             ReportTable.Columns.Add("End Time", GetType(String))
 
-            ReportTable.Columns.Add(sTotalHours, GetType(Decimal))
-            ReportTable.Columns.Add(sTotalUnits, GetType(Decimal))
-            ReportTable.Columns.Add(sTotalWages, GetType(Decimal))
+            If Not ReportTable.Columns.Contains(sTotalHours) Then ReportTable.Columns.Add(sTotalHours, GetType(Decimal))
+            If Not ReportTable.Columns.Contains(sTotalUnits) Then ReportTable.Columns.Add(sTotalUnits, GetType(Decimal))
+            If Not ReportTable.Columns.Contains(sTotalWages) Then ReportTable.Columns.Add(sTotalWages, GetType(Decimal))
 
             ReportTable.Columns.Add("Wage Type")
 
