@@ -14,7 +14,7 @@ Public Class frmRGPaidHours
     Dim dtGrid As DataTable
     Dim GridReportCols As List(Of String)
 
-    Private Sub frmRGPaidHours_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmRGPaidHours_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Loading = True
         ReportID = mstrReportID
         ReportTitle = mstrReportTitle
@@ -228,7 +228,7 @@ Public Class frmRGPaidHours
                 dc3 = New DataColumn
                 dc3.ColumnName = StringTable.StringTable.GetMessageText(572680) & i & StringTable.StringTable.GetMessageText(16844)
                 dc3.DataType = GetType(String)
-                dc3.Caption = Format(datStartDate.AddDays(i), StringTable.StringTable.GetMessageText(219136))
+                dc3.Caption = Format(datStartDate.AddDays(i - c), StringTable.StringTable.GetMessageText(219136))
                 .Columns.Add(dc3)
 
                 If Not GridReportCols.Contains(dc3.ColumnName) Then
