@@ -33,6 +33,7 @@ Public Class frmRGPayGroupSelection
 
             Helpers2.SkinModule.SkinFormAndFitScreen(fse, True)
             CType(fse, ProgressDlg).ShowDialog()
+            fse.Dispose()
         End Set
     End Property
 
@@ -248,7 +249,7 @@ Public Class frmRGPayGroupSelection
             Dim LastRow As Integer = grdPayGroups.Rows.Count - 1
             For i = 1 To LastRow
                 ' In single-group mode, ticking a row clears every other row.
-                If i <> e.Row Then
+                If i <> e.Row AndAlso grdPayGroups.Rows(i).IsNode = False Then
                     grdPayGroups(i, "Show") = False
                 End If
             Next
