@@ -378,6 +378,11 @@ Public Class frmRGPaysSummary
 
       _comodLockForm.ForceReEnableControls(Nothing)
     Catch ex As Exception
+      CompilerShims.RosterHelpers.UnlockForm(Nothing, strStartCode, True, False)
+      _comodLockForm.ForceReEnableControls(Nothing)
+      _comodFiles.GarviDex = _comodMain.Clone(objGarviDexSettings)
+      _comodFiles.Access = _comodMain.Clone(objAccess)
+      _comodFiles.StaffAPI = objSavedStaffList
       Throw ex
     End Try
 
