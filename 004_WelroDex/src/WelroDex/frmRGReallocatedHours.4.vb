@@ -42,6 +42,8 @@ Partial Public Class frmRGReallocatedHours
                 Dim FullSiteName As String = _comodFiles.GarviDex.Sites(i).FullSiteName
                 ConvertToPrintingStaff(Staff)
 
+                ' Sites with no timesheets in the window are skipped.
+                If Timesheets.Count = 0 Then Continue For
                 ' Only the first timesheet returned for each site is read.
                 Dim ts As clSubmitted = TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(GetTimesheetStartDate(Timesheets(0)), Timesheets(0), True, Nothing)
 
@@ -72,6 +74,7 @@ Partial Public Class frmRGReallocatedHours
             Dim Timesheets As List(Of ObsaTo.Core.Timesheet) = SiteFilesClass.Site_ListOfTimeSheets(Me, fromdate_timesheet, todate_timesheet, False, False, False)
             Dim FullSiteName As String = _comodFiles.GarviDex.Sites(i).FullSiteName
             Dim StaffM As clStaff = CType(ConvertToPrintingStaff(Staff), clStaff)
+            If Timesheets.Count = 0 Then Continue For
 
             Dim ts As clSubmitted = TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(GetTimesheetStartDate(Timesheets(0)), Timesheets(0), True, Nothing)
             Dim ProgrammedAwardD As ObsaTo.Core.CustomisedAward = CType(UseSubmittedCustomisedAward(ts, _comodFiles.CustomisedAwardBatches.Items("").CustomisedAward), ObsaTo.Core.CustomisedAward)
@@ -107,9 +110,10 @@ Partial Public Class frmRGReallocatedHours
 
                     If ShowHomeSite Then
                         Dim HomeSite As String = StaffM(StaffIndex).Sites(0)
-                        ' The home site must exist in the site list, because the found index is
-                        ' used without a check.
-                        Dim HomeSiteName As String = _comodFiles.GarviDex.Sites(FindSiteIndex(_comodFiles.GarviDex.Sites, HomeSite)).FullSiteName
+                        ' A home site missing from the site list is shown by its raw name.
+                        Dim HomeSiteIndex As Integer = FindSiteIndex(_comodFiles.GarviDex.Sites, HomeSite)
+                        Dim HomeSiteName As String = HomeSite
+                        If HomeSiteIndex >= 0 Then HomeSiteName = _comodFiles.GarviDex.Sites(HomeSiteIndex).FullSiteName
                         Dim StaffName As String = StaffM(StaffIndex).FullName(False, False, False, False)
                         Dim StaffPayGroup As String = StaffM(StaffIndex).PayGroup
 
