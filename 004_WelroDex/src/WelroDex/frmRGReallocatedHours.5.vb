@@ -24,7 +24,7 @@ Partial Public Class frmRGReallocatedHours
         where &= " AND SiteCodeTo = " & SqlUtils.Squote(SiteCodeTo)
         where &= "" & SqlUtils.Squote(EscapeSqlString(SqlUtils, StaffCodeFrom))
         where &= "" & SqlUtils.Squote(EscapeSqlString(SqlUtils, StaffCodeTo))
-        where &= " AND Status = " & SqlUtils.Squote(ReallocateStatus)
+        where &= " AND ReallocateStatus = " & SqlUtils.Squote(ReallocateStatus)
         where &= "" & Format(TsStartdate, "") & ""
 
         cols = _reportTable.Select(where)
