@@ -337,7 +337,7 @@ Public Class frmRGRoleSelection
     End Sub
 
     Private Sub txtfilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtfilter.TextChanged
-        btnClear.Visible = False
+        btnClear.Visible = (txtfilter.Text <> "")
         ' Turning the timer off and on restarts its 500 ms wait, so GridSelectionChanged fires
         ' once, 500 ms after the last keystroke.
         tmrFilter.Enabled = False
