@@ -251,7 +251,7 @@ Public Class frmRGRosterBudgetReport
             colDay = New DataColumn
             colDay.ColumnName = StringTable.StringTable.GetMessageText(572680) & intDay & StringTable.StringTable.GetMessageText(16844)
             colDay.DataType = GetType(String)
-            colDay.Caption = Format(datStartDate.AddDays(intDay), StringTable.StringTable.GetMessageText(219136))
+            colDay.Caption = Format(datStartDate.AddDays(intDay - intOffset), StringTable.StringTable.GetMessageText(219136))
             dt.Columns.Add(colDay)
 
             ' The list only grows. Every name in it is right-aligned in SetReportGridStyle and
@@ -565,6 +565,11 @@ Public Class frmRGRosterBudgetReport
 
             _comodLockForm.ForceReEnableControls(Nothing)
         Catch ex As Exception
+            _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(tmpClock)
+            _comodFiles.Access = _comodMain.Clone(tmpAccess)
+            _comodFiles.StaffAPI = tmpStaff
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, strUserName, True, False)
+            _comodLockForm.ForceReEnableControls(Nothing)
             Throw ex
         End Try
 
@@ -734,6 +739,10 @@ Public Class frmRGRosterBudgetReport
             ' This picks day columns 7 to 13 for the second week. It must match the offset used by
             ' MakeTempDataTablePerWk, or the cells written below will name columns the temp table
             ' does not have.
+            ' For fortnightly rosters the week slot follows the day offset within the roster.
+            If _comodFiles.GarviDex.FortnightlyRoster Then
+                intWeek = intDayInFortnight \ 7 + 1
+            End If
             Dim isNextWeek As Boolean = intWeek > 1 AndAlso _comodFiles.GarviDex.FortnightlyRoster
             Dim weekTotalColumn As String = StringTable.StringTable.GetMessageText(572694) & intWeek
             ' The grouping text spans the whole timesheet, from its start date to its last day,
@@ -742,7 +751,7 @@ Public Class frmRGRosterBudgetReport
             dateString = Format(startdateoftimesheet, dayNum) & StringTable.StringTable.GetMessageText(63582) & Format(startdateoftimesheet.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), dayNum)
 
             ' The same overlap test is applied per roster week. A week wholly outside the range
-            ' adds no rows and does not advance the week number.
+            ' adds no rows.
             If (DateTime.Compare(WeekEndDay, endDate) >= 0 And DateTime.Compare(WeekStartDay, endDate) <= 0) OrElse (DateTime.Compare(WeekEndDay, endDate) <= 0 And DateTime.Compare(WeekEndDay, startDate) >= 0) Then
 
                 ' A fresh temp table is built for every week in range, so columns and rows from an
@@ -814,11 +823,11 @@ Public Class frmRGRosterBudgetReport
                                             If chkGroupByDept.Checked Then
                                                 ' When grouping by department, only splits whose
                                                 ' department is in the filter list are summed. An
-                                                ' empty filter list matches no split here. The
+                                                ' empty filter list matches every split. The
                                                 ' department cell keeps the last matching split's
                                                 ' department.
                                                 For intSplit As Integer = 0 To objShift.Splits.Count - 1
-                                                    If deptFilters.Contains(objShift.Splits(intSplit).Department) Then
+                                                    If deptFilters.Count = 0 OrElse deptFilters.Contains(objShift.Splits(intSplit).Department) Then
                                                         trowStaff(StringTable.StringTable.GetMessageText(514438)) = objShift.Splits(intSplit).Department
                                                         sngDayWage += _Split.modAPISplit.TotalWage(objShift.Splits(intSplit), False, paygp.Columns, customisedaward2)
                                                     End If
@@ -881,9 +890,9 @@ Public Class frmRGRosterBudgetReport
 
                 If _comodFiles.GarviDex.FortnightlyRoster Then
                     ' Fortnightly rosters toggle the week number between 1 and 2: a value above 1
-                    ' drops by one, and 1 rises to 2. The caller passes the result back in, so the
-                    ' next roster week gets the other set of columns. Weekly rosters always stay
-                    ' on week 1.
+                    ' drops by one, and 1 rises to 2. The caller passes the result back in. Each
+                    ' roster week's set of columns follows its day offset. Weekly rosters always
+                    ' stay on week 1.
                     intWeek -= If(intWeek > 1, 1, -1)
                 End If
 
