@@ -200,8 +200,8 @@ Partial Public Class frmRGRosterPrint
                                                     ' Vacant shifts get a built code and name from
                                                     ' department, role and start time, so separate
                                                     ' vacant slots do not merge into one staff row.
-                                                    staffName = StringResources2.StringTable.GetMessageText(578832) & dept & StringResources2.StringTable.GetMessageText(4832) & role & StringResources2.StringTable.GetMessageText(578856) & currentShift.Splits(splitNo).StartTime.ToString(StringResources2.StringTable.GetMessageText(67500))
-                                                    staffCode = StringResources2.StringTable.GetMessageText(578832) & dept & StringResources2.StringTable.GetMessageText(4832) & role & StringResources2.StringTable.GetMessageText(578856) & currentShift.Splits(splitNo).StartTime.ToString(StringResources2.StringTable.GetMessageText(67500))
+                                                    staffName = StringResources2.StringTable.GetMessageText(578832) & dept & StringResources2.StringTable.GetMessageText(4832) & role & StringResources2.StringTable.GetMessageText(578856) & splits(splitNo).StartTime.ToString(StringResources2.StringTable.GetMessageText(67500))
+                                                    staffCode = StringResources2.StringTable.GetMessageText(578832) & dept & StringResources2.StringTable.GetMessageText(4832) & role & StringResources2.StringTable.GetMessageText(578856) & splits(splitNo).StartTime.ToString(StringResources2.StringTable.GetMessageText(67500))
                                                     ' shiftCounts is reset for each day, so vacant slots
                                                     ' with the same department, role and start time are
                                                     ' numbered 1, 2, 3 within that day. For example, two
