@@ -172,7 +172,7 @@ Public Class frmRGRosteredHours
 
                 ' A matching day closes a week: a Hours_N column goes in after it, and every date
                 ' gathered since the previous total becomes that column's list.
-                If DateString.StartsWith(WeekEndson) Then
+                If CurrentDate.ToString("ddd").StartsWith(WeekEndson) Then
                     HoursColName = "Hours_" & Counter.ToString
                     HoursDataTable.Columns.Add(HoursColName, GetType(Decimal))
                     Counter = Counter + 1
@@ -412,7 +412,7 @@ Public Class frmRGRosteredHours
                                     DateString = CurrentDateOfInterest.ToString("dd/MM/yyyy")
 
                                     ' Minutes become hours, e.g. 420 / 60 = 7.
-                                    NewRow.Item(DateString) = Format(ThisRowTotalTime / 60, "")
+                                    NewRow.Item(DateString) = If(IsDBNull(NewRow.Item(DateString)), 0D, CDec(NewRow.Item(DateString))) + CDec(Format(ThisRowTotalTime / 60, ""))
 
                                     If rdTimes.Checked Then
                                         If CurrentShift.Splits.Count > 0 Then
@@ -496,6 +496,10 @@ Public Class frmRGRosteredHours
 
             _comodLockForm.ForceReEnableControls(Nothing)
         Catch ex As Exception
+            RosterHelpers.UnlockForm(Nothing, UserName, True, False)
+            _comodLockForm.ForceReEnableControls(Nothing)
+            _comodFiles.GarviDex = SavedGarviDex
+            _comodFiles.Access = NewestestCentralAccess
             Throw ex
         End Try
 
@@ -568,9 +572,9 @@ Public Class frmRGRosteredHours
 
             datecol = Nothing
 
-            ' A total column is placed after day indexes 6, 12, 18 and so on, counted from the
-            ' start date.
-            If DayLoop > 0 And DayLoop Mod 6 = 0 Then
+            ' A total column is placed after each day that ends a week, matching the Hours_N
+            ' columns made by MakeDataTable.
+            If SRPeriodSel.dtpStart.Value.Date.AddDays(DayLoop).ToString("ddd").StartsWith(WeekEndsOn) Then
                 TotalColumnName = "Hours_" & ColCounter.ToString
                 ColCounter = ColCounter + 1
                 TotalAdded = True
