@@ -134,8 +134,8 @@ Partial Public Class frmRGSalesAndWages
         RowName = RowName.Trim()
 
         RowSearch = "Sitename = " + _reportHelper.Squote(_reportHelper.EscapeSql(Sitename))
-        RowSearch = RowSearch + " and Dept = " + _reportHelper.Squote(Dept)
-        RowSearch = RowSearch + " and RowName = " + _reportHelper.Squote(RowName)
+        RowSearch = RowSearch + " and Dept = " + _reportHelper.Squote(_reportHelper.EscapeSql(Dept))
+        RowSearch = RowSearch + " and RowName = " + _reportHelper.Squote(_reportHelper.EscapeSql(RowName))
         ' RowNumber keeps rows with the same names but a different row type apart.
         RowSearch = RowSearch + " and RowNumber = " + CInt(RowEnum).ToString
 
