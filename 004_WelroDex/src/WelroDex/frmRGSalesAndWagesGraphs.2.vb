@@ -114,9 +114,10 @@ Partial Public Class frmRGSalesAndWagesGraphs
         'End the document.
         ItemsToPrint.EndDoc()
         'Show the Print Preview dialog.
-        Dim pvw As New clSkinC1PrintPreviewDialog
-        pvw.Document = ItemsToPrint
-        pvw.ShowDialog()
+        Using pvw As New clSkinC1PrintPreviewDialog
+            pvw.Document = ItemsToPrint
+            pvw.ShowDialog()
+        End Using
         ' Run after the preview closes so the tabs are cycled once printing is done.
         CycleChartTabsToForceResize(_tabControl)
     End Sub
