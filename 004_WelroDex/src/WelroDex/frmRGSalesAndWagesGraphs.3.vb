@@ -119,7 +119,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
                     errorList.Add("Please select at least one site.")
                     ValidTab = False
                 End If
-            Case 1
+            Case 2
 
                 ValidTab = _dateRangeSelection.dtpStart.Value <= _dateRangeSelection.dtpEnd.Value
                 If Not ValidTab Then
