@@ -101,7 +101,9 @@ Partial Public Class frmRGSalesAndWagesGraphs
         ' stack copies.
         For iLoopMPG = cmdDoIt.Controls.Count - 1 To 0 Step -1
             If cmdDoIt.Controls(iLoopMPG).Name = StringResources2.StringTable.GetMessageText(581230) Then
+                Dim oldCtl As System.Windows.Forms.Control = cmdDoIt.Controls(iLoopMPG)
                 cmdDoIt.Controls.RemoveAt(iLoopMPG)
+                oldCtl.Dispose()
             End If
         Next
 
