@@ -71,6 +71,8 @@ Partial Public Class frmRGSalesAndWagesGraphs
                         ' Cleared so the saved customisation is applied on one run only.
                         LoadCustomReportID = ""
                     Catch ex As Exception
+                        LoadCustomReportID = ""
+                        MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
                     End Try
                 End If
             End With
