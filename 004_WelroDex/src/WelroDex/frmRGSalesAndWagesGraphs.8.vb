@@ -120,7 +120,7 @@ Partial Public Class frmRGSalesAndWagesGraphs
                         ' Sales are summed over every department and every timesheet covering the
                         ' date.
                         ActualSales = Math.Round(ActualSales, 2)
-                        WagesForTheDay = TimesheetUtilsv2_0._Day.modAPIDay.ActualWages(Sheet.Days(RunningDate), SiteName, Sheet.PayGroups.Columns, StaffList, "",
+                        WagesForTheDay = WagesForTheDay + TimesheetUtilsv2_0._Day.modAPIDay.ActualWages(Sheet.Days(RunningDate), SiteName, Sheet.PayGroups.Columns, StaffList, "",
                             GlobalSettings.Roster.PercentageBudgetLoading, SpreadOn, SheetAward, "")
                         WagesForTheDay = Math.Round(WagesForTheDay, 2)
                     End If
