@@ -115,9 +115,9 @@ Namespace WelroDex
                     If grdSiteList.Rows(R).Visible Then
                         site = grdSiteList(R, StringTable.StringTable.GetMessageText(528106)).ToString().ToLower()
                         grdSiteList.Rows(R).Visible = listSites.Contains(site)
-                        ' Every row still visible here ends up ticked, and every hidden row is
-                        ' unticked.
-                        grdSiteList(R, StringTable.StringTable.GetMessageText(320574)) = grdSiteList.Rows(R).Visible Or (chkToggleReportGroups.Checked AndAlso chkToggleReportGroups.Visible AndAlso grdSiteList.Rows(R).Visible)
+                        ' Rows still visible here are ticked only when the toggle is checked and
+                        ' shown, and every hidden row is unticked.
+                        grdSiteList(R, StringTable.StringTable.GetMessageText(320574)) = chkToggleReportGroups.Checked AndAlso chkToggleReportGroups.Visible AndAlso grdSiteList.Rows(R).Visible
                     Else
                         grdSiteList(R, StringTable.StringTable.GetMessageText(320574)) = False
                     End If
