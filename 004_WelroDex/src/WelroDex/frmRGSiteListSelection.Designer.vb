@@ -415,7 +415,7 @@ Partial Class frmRGSiteListSelection
         Me.btnSaveRepGroup.Name = "btnSaveRepGroup"
         Me.btnSaveRepGroup.Size = New System.Drawing.Size(162, 23)
         Me.btnSaveRepGroup.TabIndex = 3
-        Me.btnSaveRepGroup.Text = "Create & Save Report Group"
+        Me.btnSaveRepGroup.Text = "Create && Save Report Group"
         Me.btnSaveRepGroup.UseVisualStyleBackColor = True
         '
         'chkToggle
