@@ -110,9 +110,10 @@ Partial Public Class frmRGStaffList
             StaffAge = 0
             If StaffItem.DOB.Set Then
                 If IsDate(StaffItem.DOB.Value.ToString) Then
-                    ' Age is counted in whole 365-day years, so 7300 days gives 20. It stays 0
-                    ' when DOB is unset.
-                    StaffAge = CInt(Math.Floor(DateDiff(DateInterval.Day, StaffItem.DOB.Value, Now) / 365))
+                    ' Age is counted in whole calendar years, so the day before the 20th birthday
+                    ' gives 19. It stays 0 when DOB is unset.
+                    StaffAge = Now.Year - StaffItem.DOB.Value.Year
+                    If StaffItem.DOB.Value.Date > Now.Date.AddYears(-StaffAge) Then StaffAge -= 1
                     Nr("DOB") = StaffItem.DOB.Value
                 End If
             End If
