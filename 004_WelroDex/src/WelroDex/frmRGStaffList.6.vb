@@ -121,6 +121,9 @@ Partial Public Class frmRGStaffList
                 Next
 
             Catch ex As Exception
+                CompilerShims.RosterHelpers.UnlockForm(Nothing, userName, True, False)
+                _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(LSet)
+                _comodFiles.Access = CType(CloneAccess(accact), clAccess)
                 Throw ex
             End Try
 
