@@ -41,6 +41,7 @@ Public Class frmRGStaffSelection
             Dim frmProgress As System.Windows.Forms.Form = New ProgressDlg("Initializing Staff List", LoadStaff, True)
             Global.Helpers2.SkinModule.SkinFormAndFitScreen(frmProgress, True)
             CType(frmProgress, ProgressDlg).ShowDialog()
+            frmProgress.Dispose()
 
         End Set
     End Property
@@ -234,9 +235,9 @@ Public Class frmRGStaffSelection
                         End If
                     Next
                 Next
-                ' This sorts by StaffCode. CopyToDataTable throws on an empty row set, so an empty
-                ' result keeps the unsorted empty table.
-                rwDr = Me._DTStaff.Select("", StaffCode)
+                ' This sorts by site, then StaffCode. CopyToDataTable throws on an empty row set, so
+                ' an empty result keeps the unsorted empty table.
+                rwDr = Me._DTStaff.Select("", "[" & SiteType & "], [" & StaffCode & "]")
 
                 If rwDr.Length > 0 Then
                     Me._DTStaff = rwDr.CopyToDataTable
@@ -343,7 +344,7 @@ Public Class frmRGStaffSelection
     End Sub
 
     Private Sub txtfilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtfilter.TextChanged
-        Me.btnClear.Visible = False
+        Me.btnClear.Visible = (Me.txtfilter.Text <> "")
         Me.chkMatchbyText.Enabled = True
         ApplyFilter()
     End Sub
