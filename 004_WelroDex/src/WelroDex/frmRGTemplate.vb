@@ -6,8 +6,8 @@ Public Class frmRGTemplate
 
     Private Utils1 As Utils
 
-    Private sitLst As frmRGSiteListSelection
-    Private dtRng As frmRGDateRangeCollector
+    Private sitLst As New frmRGSiteListSelection
+    Private dtRng As New frmRGDateRangeCollector(False)
     Private dtsEmployees As SortedList(Of String, clStaff)
     Private dtbResults As DataTable
 
@@ -243,7 +243,11 @@ Public Class frmRGTemplate
             End If
 
         Catch ex As Exception
-            Throw ex
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, strUser, True, False)
+            _comodLockForm.ForceReEnableControls(Nothing)
+            _comodFiles.GarviDex = _comodMain.Clone(Of clGarviDexSettings)(savedSettings)
+            _comodFiles.Access = _comodMain.Clone(savedAccess)
+            Throw
         End Try
 
         Dim dtcx As clGRidActions.ClColumnProperties
