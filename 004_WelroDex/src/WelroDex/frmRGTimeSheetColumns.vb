@@ -146,9 +146,9 @@ Public Class frmRGTimeSheetColumns
                 End If
         End Select
 
-        ' Only the collected messages decide the result here, replacing any value set in the cases
-        ' above.
-        ValidTabInfo = msg.Count = 0
+        ' The result is also False when any message was collected, keeping any False set in the
+        ' cases above.
+        ValidTabInfo = ValidTabInfo AndAlso msg.Count = 0
 
         Dim Msg2 As String = ""
         For Each sMsg As String In msg
@@ -360,7 +360,7 @@ Public Class frmRGTimeSheetColumns
         Dim ColKey As Integer
         Dim TSColName As String
         Dim Hours As Single
-        Dim Paid As Integer
+        Dim Paid As Single
         Dim WeekNum As Integer
 
         For SiteCount As Integer = 0 To mSiteSelection(False) - 1
@@ -398,11 +398,9 @@ Public Class frmRGTimeSheetColumns
                                                     ' gives 1.5.
                                                     Hours = TimesheetUtilsv2_0._Split.modAPISplit.GetColMinutes(TSSplit, ColKey, 0) / 60
                                                     If Not Timesh.PayGroups.Columns(ColKey).ExclFromHrsPaid Then
-                                                        ' CInt rounds to the nearest whole number with ties
-                                                        ' to even, so 12.5 becomes 12 and 13.5 becomes 14.
-                                                        ' Cents are dropped before anything is totalled.
+                                                        ' Cents are kept so totals are not rounded per split.
                                                         ' Columns excluded from hours paid keep Paid at 0.
-                                                        Paid = CInt(TimesheetUtilsv2_0._Split.modAPISplit.GetColumnWage(TSSplit, ColKey, True, Timesh.PayGroups.Columns, TSAward, False))
+                                                        Paid = CSng(TimesheetUtilsv2_0._Split.modAPISplit.GetColumnWage(TSSplit, ColKey, True, Timesh.PayGroups.Columns, TSAward, False))
                                                     End If
                                                     ' Both flag lists are filled from every column met,
                                                     ' selected or not, and are never cleared, so they
@@ -419,11 +417,11 @@ Public Class frmRGTimeSheetColumns
                                                         End If
                                                     End If
                                                     If SelectedColumns.Contains(TSColName) Then
-                                                        ' Weeks count back from the end date. A shift on the
-                                                        ' end date gives 0 \ 7 + 1 = 1, and one on the start
-                                                        ' date, 13 days earlier, gives 13 \ 7 + 1 = 2.
+                                                        ' Weeks count forward from the start date. A shift on
+                                                        ' the start date gives 0 \ 7 + 1 = 1, and one on the
+                                                        ' end date, 13 days later, gives 13 \ 7 + 1 = 2.
                                                         ' AddRow relies on this staying 1 or 2.
-                                                        WeekNum = CInt(DateDiff(DateInterval.Day, ShiftDate, ParmEndDate) \ 7 + 1)
+                                                        WeekNum = CInt(DateDiff(DateInterval.Day, ParmStartDate, ShiftDate) \ 7 + 1)
                                                         AddRow(CurrentSite, SiteName, TSShift.StaffCode, SelectedSite.FullStaffName(TSShift.StaffCode, False, Nothing), ShiftDate, WeekNum, ParmStartDate, ParmEndDate, TSColName, Hours, Paid)
                                                     End If
                                                 Next
@@ -498,9 +496,9 @@ Public Class frmRGTimeSheetColumns
     Public Sub AddRow(ByVal SiteCode As String, ByVal SiteName As String, ByVal StaffCode As String, ByVal StaffName As String, ByVal WhichDate As Date, ByVal WeekNum As Integer, ByVal FromDate As Date, ByVal Todate As Date, ByVal TSColName As String, ByVal Hours As Single, ByVal Paid As Single)
         ' There is one row per site code, staff code, trimmed pay column name and week number. A
         ' matching row is added to rather than duplicated.
-        Dim Filter As String = StringTable.StringTable.GetMessageText(552820) & mUtils.Squote(SiteCode)
+        Dim Filter As String = StringTable.StringTable.GetMessageText(552820) & mUtils.Squote(mUtils.EscapeSql(SiteCode))
         Filter = Filter & StringTable.StringTable.GetMessageText(552846) & mUtils.Squote(mUtils.EscapeSql(StaffCode))
-        Filter = Filter & StringTable.StringTable.GetMessageText(587754) & mUtils.Squote(TSColName.Trim())
+        Filter = Filter & StringTable.StringTable.GetMessageText(587754) & mUtils.Squote(mUtils.EscapeSql(TSColName.Trim()))
         Filter = Filter & StringTable.StringTable.GetMessageText(587810) & WeekNum.ToString()
         Dim FoundRows() As DataRow = mData.Select(Filter)
 
@@ -628,7 +626,7 @@ Public Class frmRGTimeSheetColumns
 
         Public Class SiteTotals
             Public SiteCode As String
-            Public Dates As List(Of DateTotals)
+            Public Dates As List(Of DateTotals) = New List(Of DateTotals)
 
             Public Class DateTotals
                 Public DateKey As String
