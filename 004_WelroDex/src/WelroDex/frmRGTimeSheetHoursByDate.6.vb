@@ -207,8 +207,8 @@ Partial Public Class frmRGTimeSheetHoursByDate
             End If
 
             If doesSplitGoInPayColumn AndAlso addHours Then
-                ' The pay total adds ColumnHours, while the date pay column adds HoursPaid.
-                row.Item(ColumnID.TOTAL_PAY) = row.Item(ColumnID.TOTAL_PAY) + ColumnHours
+                ' The pay total adds HoursPaid, as the date pay column does.
+                row.Item(ColumnID.TOTAL_PAY) = row.Item(ColumnID.TOTAL_PAY) + HoursPaid
                 ColumnNames.Remove(ColumnID.TOTAL_PAY)
             End If
 
