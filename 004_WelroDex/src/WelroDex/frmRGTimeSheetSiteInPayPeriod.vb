@@ -17,6 +17,7 @@ Public Class frmRGTimeSheetSiteInPayPeriod   ' Lists the sites due in the pay pe
     Private _colorSubmittedBack As Color = Color.LightGreen
     Private _colorOriginalBack As Color = Color.PaleVioletRed
     Public Event InfoChanged()
+    Private _colourSettings As clGarviDexSettings
 
     Public Sub New()
         InitializeComponent()
@@ -215,6 +216,7 @@ Public Class frmRGTimeSheetSiteInPayPeriod   ' Lists the sites due in the pay pe
         TimesheetStatus = Nothing
         If Not ListStatus(Me, CheckSeparateStores, TimesheetType.PAYROLL, myDateTime, TimesheetStatus, showMessages) Then Exit Sub
 
+        _colourSettings = settings
         itemCount = _lvwStores.Items.Count - 1
         For TimesheetCount = 0 To itemCount
             SetStoreColour(_lvwStores.Items(TimesheetCount), tmpTmSt, TimesheetStatus)
@@ -233,9 +235,9 @@ Public Class frmRGTimeSheetSiteInPayPeriod   ' Lists the sites due in the pay pe
         Dim payrollCount As Integer, originalCount As Integer
 
         x = CInt(lvi.Tag)
-        strTimesheetID = GarviDex.Sites(x).SeparatePayrollForMainSite
+        strTimesheetID = _colourSettings.Sites(x).SeparatePayrollForMainSite
         If strTimesheetID = "" Then
-            strTimesheetID = GarviDex.Sites(x).SiteName
+            strTimesheetID = _colourSettings.Sites(x).SiteName
         End If
 
         maxPayroll = TimesheetStatus.Count - 1
