@@ -438,6 +438,10 @@ Namespace WelroDex
                     End If
 
                 Catch ex As Exception
+                    CompilerShims.RosterHelpers.UnlockForm(Nothing, UsernameLoggedIn, True, False)
+                    _comodFiles.GarviDex = _comodMain.Clone(GarviDex)
+                    _comodFiles.Access = _comodMain.Clone(Access)
+                    _comodFiles.StaffAPI = StaffAPI
                     Throw ex
                 End Try
 
