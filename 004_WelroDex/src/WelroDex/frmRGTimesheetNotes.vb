@@ -357,7 +357,7 @@ Public Class frmRGTimesheetNotes
             col.PageBreak = True
             col.GroupBy = True
 
-            col = .addColumn("Timesheet Date", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
+            col = .addColumn("TsDate", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
             col.PageBreak = False
             col.GroupBy = True
 
