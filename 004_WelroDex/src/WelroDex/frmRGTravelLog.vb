@@ -151,14 +151,13 @@ Public Class frmRGTravelLog
             nRow("Travel Miles") = Dr("total_miles") / 10000
         End If
 
-        If Not IsDBNull(nRow("Travel Time")) AndAlso Not IsDBNull(nRow("Travel Miles")) Then
-            nRow("Business Miles") = nRow("Travel Miles") - nRow("Travel Time")
+        If Not IsDBNull(Dr("miles_private_use")) AndAlso Not IsDBNull(nRow("Travel Miles")) Then
+            nRow("Business Miles") = nRow("Travel Miles") - Dr("miles_private_use") / 10000
         End If
 
         If Not IsDBNull(Dr("miles_private_use")) Then
-            ' Integer division drops the fraction, unlike the "/" used for minutes and miles:
-            ' 25000 \ 10000 gives 2, not 2.5.
-            nRow("Private Use Minutes") = Dr("miles_private_use") \ 10000
+            ' Scaled by 10000 like minutes and miles, so 25000 becomes 2.5.
+            nRow("Private Use Minutes") = Dr("miles_private_use") / 10000
         End If
 
         If Not IsDBNull(Dr("start_place")) Then
