@@ -355,8 +355,6 @@ Public Class frmRGUnavailability
                     End If
                 End If
 
-                If Debugger.IsAttached Then Debugger.Break()
-
                 Isunavail = False
                 ' Keeps entries that overlap the report range: those ending on or after EndDate
                 ' while starting on or before it, and those ending inside the range.
@@ -609,7 +607,7 @@ Public Class frmRGUnavailability
 
             Next
         Catch ex As Exception
-
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
 
         SetReportGenInfo()
