@@ -119,16 +119,18 @@ Public Class frmReportGen
 
         ' RunRoutine runs on a new thread named GetData and Finish returns at once, so the routine
         ' must marshal any change to controls back to the UI thread.
-        SyncLock ReportInfo.RunRoutine
-            If Not ReportInfo.RunRoutine Is Nothing Then
-                Try
-                    Dim GetNewData As New Threading.Thread(ReportInfo.RunRoutine)
-                    GetNewData.Name = "GetData"
-                    GetNewData.Start()
-                Catch ex As Exception
-                End Try
-            End If
-        End SyncLock
+        If ReportInfo.RunRoutine IsNot Nothing Then
+            SyncLock ReportInfo.RunRoutine
+                If Not ReportInfo.RunRoutine Is Nothing Then
+                    Try
+                        Dim GetNewData As New Threading.Thread(ReportInfo.RunRoutine)
+                        GetNewData.Name = "GetData"
+                        GetNewData.Start()
+                    Catch ex As Exception
+                    End Try
+                End If
+            End SyncLock
+        End If
 
     End Sub
 
