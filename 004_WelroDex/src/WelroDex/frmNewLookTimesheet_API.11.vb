@@ -206,8 +206,8 @@ Partial Public Class frmNewLookTimesheet_API
         Dim strHours As String
         Dim sngHours As Single
 
-        ' A value of -1 means there is no adjustment column, so nothing is written.
-        If intAdjustmentColumn = -1 Then Exit Sub
+        ' A value of -1 means the column is not in the grid, so nothing is written.
+        If intGridColumn = -1 Then Exit Sub
 
         ' Adjustment hours come from the cell's Tag, not its Value.
         strHours = CStr(ngrSubmit.Rows(intRow).Cells(intGridColumn).Tag.ToString())
