@@ -93,6 +93,8 @@ Partial Public Class frmStaffSelect_API
                 If Not PayGroupFilter.Contains(UctComboboxChecklist1.Items.Item(e.Index).ToString) Then
                     PayGroupFilter.Add(UctComboboxChecklist1.Items.Item(e.Index))
                 End If
+            ElseIf e.Index <> 0 AndAlso e.NewValue = CheckState.Unchecked Then
+                PayGroupFilter.Remove(UctComboboxChecklist1.Items.Item(e.Index).ToString)
             End If
         End If
 
