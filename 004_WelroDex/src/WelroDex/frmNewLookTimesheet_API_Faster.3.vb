@@ -121,8 +121,8 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 				' start date and not before the current year. Otherwise the user enters them by
 				' hand.
 				If GetEntryCount(PubHols) > 0 AndAlso CompareDates(ParseDate(PubHols(0).DateValue.ToShortDateString()), CDate(_startDate.ToShortDateString())) >= 0 AndAlso PubHols(0).DateValue.Year >= GetCurrentDateTime().Date.Year Then
-					' Always fills 14 days, even for a weekly timesheet.
-					For dayLoop = 0 To 13
+					' Fills 14 days for a fortnightly timesheet, otherwise 7.
+					For dayLoop = 0 To If(GarviDex.FortnightlyTimesheet, 13, 6)
 						Dim dayToCheck As Date = _startDate.AddDays(dayLoop)
 						CType(GetDayEntry(_timesheet.Days, dayToCheck), ObsaTo.Core.Timesheet.Day).PHParts = GetPHPartsForDay(dayToCheck, PubHols, LocHols, True, Nothing)
 					Next
