@@ -187,16 +187,17 @@ Partial Public Class frmNewLookTimesheet_API_Faster
             Return True
         Else
 
-            ' Cancel deletes the auto-save and keeps the old departments. No switches without
-            ' confirming. Yes confirms or reopens first and aborts if that fails.
+            ' Cancel keeps the auto-save and the old departments. No deletes the auto-save and
+            ' switches without confirming. Yes confirms or reopens first and aborts if that fails.
             If _timesheetSource.Changed Then
 
                 Dim dlgRes As System.Windows.Forms.DialogResult
                 dlgRes = WelroDex.MessageBox.modMessageBox.Show(Me, StringTable.GetMessageText(625482), StringTable.GetMessageText(625590), System.Windows.Forms.MessageBoxButtons.YesNoCancel)
 
                 If dlgRes = System.Windows.Forms.DialogResult.Cancel Then
-                    _comodMain.DeleteAutoSaveTimesheet()
                     Return False
+                ElseIf dlgRes = System.Windows.Forms.DialogResult.No Then
+                    _comodMain.DeleteAutoSaveTimesheet()
                 ElseIf dlgRes = System.Windows.Forms.DialogResult.Yes Then
 
                     Using New AppSettings.ControlHelpers.WaitingOverlay(Me)
