@@ -189,7 +189,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 
             ' Cancel keeps the auto-save and the old departments. No deletes the auto-save and
             ' switches without confirming. Yes confirms or reopens first and aborts if that fails.
-            If _timesheetSource.Changed Then
+            If _timesheetSource IsNot Nothing AndAlso _timesheetSource.Changed Then
 
                 Dim dlgRes As System.Windows.Forms.DialogResult
                 dlgRes = WelroDex.MessageBox.modMessageBox.Show(Me, StringTable.GetMessageText(625482), StringTable.GetMessageText(625590), System.Windows.Forms.MessageBoxButtons.YesNoCancel)
