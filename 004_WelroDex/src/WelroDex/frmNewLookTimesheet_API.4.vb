@@ -131,7 +131,7 @@ Partial Public Class frmNewLookTimesheet_API
             End If
         End If
 
-        If Me._timesheetSource.Changed Then
+        If Me._timesheetSource IsNot Nothing AndAlso Me._timesheetSource.Changed Then
             Dim blnAllowNavigation As DialogResult = WelroDex.MessageBox.modMessageBox.Show(Me, "Warning: By proceeding, you will lose any timesheet changes made on this screen." & vbNewLine & "Are you sure you want to do this?", "Proceed?", System.Windows.Forms.MessageBoxButtons.YesNoCancel)
 
             ' Cancel stays, Yes confirms the current day first, No discards the autosaved
