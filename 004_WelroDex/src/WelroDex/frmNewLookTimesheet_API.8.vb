@@ -42,9 +42,9 @@ Partial Public Class frmNewLookTimesheet_API
 						' period is refreshed.
 						If CDate(_comodFiles.PubHols(0).DateValue.ToShortDateString()) >= CDate(StartDate.ToShortDateString()) Then
 							If _comodFiles.PubHols(0).DateValue.Year >= Now.Date.Year Then
-								' Always fills 14 days from StartDate, even for a weekly
-								' timesheet.
-								For lp As Integer = 0 To 13
+								' Fills 14 days from StartDate for a fortnightly timesheet,
+								' otherwise 7.
+								For lp As Integer = 0 To If(LoadFortnightlyTimesheet(_comodFiles.GarviDex, StartDate, EndDate), 13, 6)
 									Dim dDay As Date = StartDate.AddDays(lp)
 									' Confirmed days keep their existing holiday parts.
 									If Not _timesheet.Days(dDay).IsConfirmed Then

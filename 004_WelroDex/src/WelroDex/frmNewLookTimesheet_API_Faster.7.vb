@@ -73,9 +73,9 @@ Partial Public Class frmNewLookTimesheet_API_Faster
                     ' passes.
                     If CDate(_comodFiles.PubHols(0).DateValue.ToShortDateString()) >= CDate(mdWeekStart.ToShortDateString()) Then
                         If _comodFiles.PubHols(0).DateValue.Year >= Now.Date.Year Then
-                            ' This always covers 14 days, whatever the fortnightly setting.
+                            ' This covers 14 days for a fortnightly timesheet, otherwise 7.
                             ' Confirmed days keep the public holiday parts they already have.
-                            For i = 0 To 13
+                            For i = 0 To If(_comodFiles.GarviDex.FortnightlyTimesheet, 13, 6)
                                 dtDay = mdWeekStart.AddDays(i)
                                 If Not _timesheet.Days(dtDay).IsConfirmed Then
                                     _timesheet.Days(dtDay).PHParts = _comodMain.GetPHPartsForDay(dtDay, _comodFiles.PubHols, _comodFiles.LocHols, True, Nothing)
