@@ -104,6 +104,7 @@ Partial Public Class frmNewLookTimesheet_API
         ShowToolbarAction(PrintForm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(AddressOf _comodMain.RosterPrintDepartments))
         Call ShowDialogWithOwner(PrintForm, Me)
         HideToolbarAction(PrintForm, New DepartmentPrinting.PrintOptionsForm.PrintRequestedHandler(AddressOf _comodMain.RosterPrintDepartments))
+        PrintForm.Dispose()
 
     End Sub
 
