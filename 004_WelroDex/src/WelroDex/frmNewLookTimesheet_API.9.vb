@@ -17,7 +17,9 @@ Partial Public Class frmNewLookTimesheet_API : Inherits Form
         Dim OldPHPart As Timesheet.PHPart
 
         Dim WholeTimesheetMISL As Timesheet = Nothing, Submitted As clSubmitted = Nothing
-        _comodSerialise.ReadSubmitted(Me, Username, StartDate, App.RosterHelpers.CurrentStaff, WholeTimesheetJSON, WholeTimesheetMISL, Submitted, False, False, False)
+        If Not _comodSerialise.ReadSubmitted(Me, Username, StartDate, App.RosterHelpers.CurrentStaff, WholeTimesheetJSON, WholeTimesheetMISL, Submitted, False, False, False) Then
+            Exit Sub
+        End If
 
         If _comodMain.FortnightlyTimesheetFromDates(_comodFiles.GarviDex, StartDate, EndDate) Then
             LastSelectedAllow = 13
