@@ -28,9 +28,11 @@ Public Class frmNewLookStoreRoles
         Dim Temp_GSS As clGlobalSettings = _comodMain.Clone(Of clGlobalSettings)(_comodFiles.GlobalSettings)
 
         ' Anything but OK skips the reload.
-        If New frmNewLookImportDepartmentsAndRoles(False, False, Temp_LSS, Temp_GSS.MYOB).ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
-            Exit Sub
-        End If
+        Using frmImport As New frmNewLookImportDepartmentsAndRoles(False, False, Temp_LSS, Temp_GSS.MYOB)
+            If frmImport.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+                Exit Sub
+            End If
+        End Using
 
         CallShown()
 
