@@ -81,12 +81,18 @@ Partial Public Class frmOnboardingConfig
         ' The total starts with the files already attached, so the 40 MB limit covers everything
         ' attached, not just this selection.
         For Each fname In _files
-            flen += My.Computer.FileSystem.GetFileInfo(fname).Length
+            If My.Computer.FileSystem.FileExists(fname) Then
+                flen += My.Computer.FileSystem.GetFileInfo(fname).Length
+            End If
         Next
 
         i = 0
         Do While i < filze.Length
             fpath = filze(i)
+            If _files.Contains(fpath) Then
+                i += 1
+                Continue Do
+            End If
             flen += My.Computer.FileSystem.GetFileInfo(fpath).Length
             ' A file is kept only if the running total stays below 40,000,000 bytes and the file
             ' itself is at most 5,000,000 bytes. With 38 MB already attached, a 3 MB file is
