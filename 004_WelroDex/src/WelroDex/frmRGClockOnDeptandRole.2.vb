@@ -114,7 +114,7 @@ Partial Public Class frmRGClockOnDeptandRole
         rdFirstSurname.Checked = True
 
         ' Default to the current month
-        SrPeriodSel.dtpStart.Value = CDate("01/" & Format(Now, "MM/yyyy"))
+        SrPeriodSel.dtpStart.Value = New DateTime(Now.Year, Now.Month, 1)
         ' Adding a month and then taking away a day gives the last day of the month, so 1 February
         ' ends on 28 or 29 February.
         SrPeriodSel.dtpEnd.Value = SrPeriodSel.dtpStart.Value.AddMonths(1).AddDays(-1)
