@@ -206,12 +206,14 @@ Namespace WelroDex
                                         ' is shown as 8.5 hours.
                                         HoursWorked = Duration.TotalMinutes
 
-                                        If RoleName = Role Then InProgress = True
-
-                                        ' Sums every remaining split in the shift, so the summary
-                                        ' hours include other selected leave roles as well as this
-                                        ' one.
-                                        TotalHours += HoursWorked
+                                        ' Only splits of this role are summed and give the summary
+                                        ' row its first and last split.
+                                        If RoleName = Role Then
+                                            If Not InProgress Then FirstSplit = CType(SplitObject, Roster.Split)
+                                            LastSplit = CType(SplitObject, Roster.Split)
+                                            InProgress = True
+                                            TotalHours += HoursWorked
+                                        End If
 
                                         If chkShowShifts.Checked Then
                                             If RoleName = Role Then
@@ -223,10 +225,7 @@ Namespace WelroDex
 
                                     If Not chkShowShifts.Checked And InProgress Then
                                         ' The summary row runs from the start of the first
-                                        ' remaining split to the end of the last one.
-                                        FirstSplit = ShiftDateDic(StaffCode)(pDate).Splits(0)
-                                        LastSplit = ShiftDateDic(StaffCode)(pDate).Splits(ShiftDateDic(StaffCode)(pDate).Splits.Count - 1)
-
+                                        ' split of this role to the end of its last one.
                                         StartTime = New TimeSpan(FirstSplit.StartTime.Hour, FirstSplit.StartTime.Minute, 0)
                                         EndTime = New TimeSpan(LastSplit.EndTime.Hour, LastSplit.EndTime.Minute, 0)
 

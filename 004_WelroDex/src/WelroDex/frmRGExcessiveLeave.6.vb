@@ -182,6 +182,8 @@ Partial Public Class frmRGExcessiveLeave
                     If GetPeriodDate(LeaveDate).ToString(StringTable.StringTable.GetMessageText(523812)) = PeriodText Then
 
                         Dim RoleFound As Boolean = False
+                        Dim splte As ObsaTo.Core.Timesheet.Split = Nothing
+                        Dim splLast As ObsaTo.Core.Timesheet.Split = Nothing
 
                         For Each SplitItem As Object In StaffLeaveDays(StaffCode)(LeaveDate).Splits
 
@@ -193,13 +195,13 @@ Partial Public Class frmRGExcessiveLeave
                             Dim Worked As TimeSpan = FinishTime - StartTime
                             Dim WorkedMinutes As Double = Worked.TotalMinutes
 
+                            ' The day total adds only the splits of this role.
                             If SplitRole = Role Then
+                                If Not RoleFound Then splte = CType(SplitItem, ObsaTo.Core.Timesheet.Split)
+                                splLast = CType(SplitItem, ObsaTo.Core.Timesheet.Split)
                                 RoleFound = True
+                                TotalLeave = CSng(TotalLeave + WorkedMinutes)
                             End If
-
-                            ' The day total adds every remaining split, so it covers all selected
-                            ' leave roles on that day, not only this role.
-                            TotalLeave = CSng(TotalLeave + WorkedMinutes)
 
                             If chkShowShifts.Checked Then
                                 If SplitRole = Role Then
@@ -212,10 +214,8 @@ Partial Public Class frmRGExcessiveLeave
                         Next
 
                         ' A summary row is written only for days that include this role. It runs
-                        ' from the first split's start to the last split's finish.
+                        ' from the start of this role's first split to the finish of its last.
                         If Not chkShowShifts.Checked And RoleFound Then
-                            Dim splte As ObsaTo.Core.Timesheet.Split = StaffLeaveDays(StaffCode)(LeaveDate).Splits(0)
-                            Dim splLast As ObsaTo.Core.Timesheet.Split = StaffLeaveDays(StaffCode)(LeaveDate).Splits(StaffLeaveDays(StaffCode)(LeaveDate).Splits.Count - 1)
                             Dim Lv_Start As New TimeSpan(splte.StartTime.Hour, splte.StartTime.Minute, 0)
                             Dim Lv_Finish As New TimeSpan(splLast.EndTime.Hour, splLast.EndTime.Minute, 0)
                             AddRow(ThisSite.SiteName(), FullName, staff.PayGroup, _PayGroup, Role, tmpRole, tmpBalance, PeriodText,
