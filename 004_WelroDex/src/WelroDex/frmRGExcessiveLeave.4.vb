@@ -124,6 +124,7 @@ Partial Public Class frmRGExcessiveLeave
                                     Dim spltStart As New TimeSpan(splt.Span.StartTime.Hour, splt.Span.StartTime.Minute, 0)
                                     Dim spltEnd As New TimeSpan(splt.Span.EndTime.Hour, splt.Span.EndTime.Minute, 0)
                                     Dim length As TimeSpan = spltEnd - spltStart
+                                    If length < TimeSpan.Zero Then length = length.Add(TimeSpan.FromDays(1))
                                     Dim dblLength As Double = length.TotalMinutes
                                     If spltRole = thisRole Then
                                         If Not thissplitlic Then roleFirst = splt.Span

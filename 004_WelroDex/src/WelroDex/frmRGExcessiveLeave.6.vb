@@ -193,6 +193,7 @@ Partial Public Class frmRGExcessiveLeave
                             Dim StartTime As New TimeSpan(CInt(SplitItem.StartTime.Hour), CInt(SplitItem.StartTime.Minute), 0)
                             Dim FinishTime As New TimeSpan(CInt(SplitItem.EndTime.Hour), CInt(SplitItem.EndTime.Minute), 0)
                             Dim Worked As TimeSpan = FinishTime - StartTime
+                            If Worked < TimeSpan.Zero Then Worked = Worked.Add(TimeSpan.FromDays(1))
                             Dim WorkedMinutes As Double = Worked.TotalMinutes
 
                             ' The day total adds only the splits of this role.
