@@ -205,7 +205,7 @@ Partial Public Class frmRGClockOnDeptandRole
                 Else
                     Total = 0
                 End If
-                AddLeaveRow(SiteCode, ThisStaffID, StaffName, SiteName, DeptName, CDate(ThisDateText), StartTime, EndTime, SplitRole, Total)
+                AddLeaveRow(SiteCode, ThisStaffID, StaffName, SiteName, DeptName, Date.ParseExact(ThisDateText, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), StartTime, EndTime, SplitRole, Total)
             Next
         Next
     End Sub
