@@ -138,15 +138,15 @@ Partial Public Class frmRGReallocatedHours
                                         If lStaffItem.Sites.Count > 0 Then
                                             If lStaffItem.Sites(0) <> lSiteName Then
                                                 ' An outgoing row runs from the site whose timesheet
-                                            ' holds the shift to the staff member's home site.
-                                            lFromSite = lSiteName
-                                            lToSite = lStaffItem.Sites(0)
-                                            lToSiteIndex = CInt(CallByName(_comodFiles.GarviDex.Sites, LookupText(16690), CallType.Method, lToSite))
-                                            lToSiteName = _comodFiles.GarviDex.Sites(lToSiteIndex).FullSiteName
-                                            lAdd = True
+                                                ' holds the shift to the staff member's home site.
+                                                lFromSite = lSiteName
+                                                lToSite = lStaffItem.Sites(0)
+                                                lToSiteIndex = CInt(CallByName(_comodFiles.GarviDex.Sites, LookupText(16690), CallType.Method, lToSite))
+                                                lToSiteName = If(lToSiteIndex >= 0, _comodFiles.GarviDex.Sites(lToSiteIndex).FullSiteName, CStr(lToSite))
+                                                lAdd = True
 
-                                            ' Under the TABS payroll format, a transfer between
-                                            ' two sites of the same payroll entity is not
+                                                ' Under the TABS payroll format, a transfer between
+                                                ' two sites of the same payroll entity is not
                                                 ' reported. A blank entity never suppresses a row,
                                                 ' even when both sides are blank.
                                                 If _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
