@@ -268,8 +268,8 @@ Partial Public Class frmRGRosterPrint
                                                 ' heading rows for it.
                                                 AddRow(siteCode, siteFiles.SiteName(), staffName, staffCode, weekStart, Nothing, Nothing, dateText, splits(splitNo).StartTime, splits(splitNo).EndTime, splits(splitNo))
 
-                                                prevDept = currentShift.Splits(splitNo).Department
-                                                prevRole = currentShift.Splits(splitNo).Role
+                                                prevDept = splits(splitNo).Department
+                                                prevRole = splits(splitNo).Role
                                             Next
                                         End If
                                         currentShift = Nothing
