@@ -28,7 +28,7 @@ Partial Public Class frmExportStaffToXL
                 ElseIf CurrentStatus = "New Starters".ToUpper Then
                     ' DataTable expressions take date literals as #MM/dd/yyyy#. With no time part,
                     ' this keeps staff starting today or later.
-                    finalFilter = "tblStaff_StartDate >= #" & Format(Now, "MM/dd/yyyy") & "#"
+                    finalFilter = "tblStaff_StartDate >= #" & Now.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#"
                     finalFilter = finalFilter & " "
                     filters.Add(finalFilter)
                 ElseIf CurrentStatus = "Inactive".ToUpper Then
