@@ -824,6 +824,11 @@ Partial Public Class frmRGMultiSiteTimeSheet
             End If
 
         Catch ex As Exception
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, UserName, True, False)
+            _comodLockForm.ForceReEnableControls(Nothing)
+            _comodFiles.GarviDex = _comodMain.Clone(GarviDex)
+            _comodFiles.Access = _comodMain.Clone(Access)
+            _comodFiles.StaffAPI = API
             Throw ex
         End Try
 
