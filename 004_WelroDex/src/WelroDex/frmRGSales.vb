@@ -104,7 +104,7 @@ Public Class frmRGSales
                 ErrArr.Add(StringTable.StringTable.GetMessageText(549002))
                 MyRet = False
             End If
-        ElseIf Selected = 1 Then
+        ElseIf Selected = 2 Then
             ' Equal start and end dates pass.
             MyRet = frmDates.dtpStart.Value <= frmDates.dtpEnd.Value
             If Not MyRet Then
@@ -314,8 +314,8 @@ Public Class frmRGSales
         RowName = RowName.Trim
 
         SearchStr = StringTable.StringTable.GetMessageText(579468) & ReportHelper.Squote(ReportHelper.EscapeSql(Sitename))
-        SearchStr = SearchStr & StringTable.StringTable.GetMessageText(579500) & ReportHelper.Squote(Dept)
-        SearchStr = SearchStr & StringTable.StringTable.GetMessageText(579544) & ReportHelper.Squote(RowName)
+        SearchStr = SearchStr & StringTable.StringTable.GetMessageText(579500) & ReportHelper.Squote(ReportHelper.EscapeSql(Dept))
+        SearchStr = SearchStr & StringTable.StringTable.GetMessageText(579544) & ReportHelper.Squote(ReportHelper.EscapeSql(RowName))
         SearchStr = SearchStr & StringTable.StringTable.GetMessageText(579586) & CInt(RowEnum).ToString
 
         TempTable = mResultsTable
@@ -376,6 +376,7 @@ Public Class frmRGSales
         Dim PctBase As Single, PctVal As Single, PctResult As Single
         Dim StopCounter As Long, StartCounter As Long
         Dim DayColName As String, WeekColName As String, LastWeekColName As String
+        Dim PrevDayColName As String
         Dim WeekAdded As Boolean
         Dim ColProps As clGRidActions.ClColumnProperties
 
@@ -503,8 +504,8 @@ Public Class frmRGSales
                         DeptKey = Split(RowKeyText, StringTable.StringTable.GetMessageText(33444))(1)
                     End If
 
-                    SearchStr = StringTable.StringTable.GetMessageText(552820) & ReportHelper.Squote(SiteKey)
-                    SearchStr = SearchStr & StringTable.StringTable.GetMessageText(571704) & ReportHelper.Squote(DeptKey)
+                    SearchStr = StringTable.StringTable.GetMessageText(552820) & ReportHelper.Squote(ReportHelper.EscapeSql(SiteKey))
+                    SearchStr = SearchStr & StringTable.StringTable.GetMessageText(571704) & ReportHelper.Squote(ReportHelper.EscapeSql(DeptKey))
                     XRows = mResultsTable.Select(SearchStr)
 
                     ' The filter must match at least 14 rows, or these indexes throw
@@ -569,22 +570,30 @@ Public Class frmRGSales
             MaxColWidth = 70
             UsingFromDate = StringTable.StringTable.GetMessageText(496520)
 
-            ' Grid columns are laid out one per calendar day counted from the start date, followed
-            ' by week columns and the grand total.
+            ' Grid columns are laid out one per date column of the table, counted from the start
+            ' date, followed by week columns and the grand total.
             StopCounter = DateDiff(DateInterval.Day, frmDates.dtpStart.Value.Date, frmDates.dtpEnd.Value.Date)
+            PrevDayColName = ""
             For StartCounter = 0 To StopCounter
                 WeekAdded = False
                 CurDate = frmDates.dtpStart.Value
                 CurDate = CurDate.Date
                 CurDate = CurDate.AddDays(StartCounter)
+                If frmDates.DatePeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Week Then
+                    CurDate = ReportHelper.EOWDate(CurDate)
+                ElseIf frmDates.DatePeriodType = frmRGDateRangeOrPeriodSelection.ePeriodType.Month Then
+                    CurDate = ReportHelper.EOMDate(CurDate)
+                End If
                 DayColName = CurDate.ToString(StringTable.StringTable.GetMessageText(69968))
+                If DayColName = PrevDayColName Then Continue For
+                PrevDayColName = DayColName
 
                 ColProps = GridActions.addColumn(DayColName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
                 ColProps.ColumnFormat = UsingFromDate
                 ColProps.WordWrap = True
                 ColProps.WordWrapColWidth = MaxColWidth
 
-                If (StartCounter + 1) Mod 7 = 0 Then
+                If frmDates.DatePeriodType = 0 And DayColName.StartsWith(WeekEndString) Then
                     WeekColName = StringTable.StringTable.GetMessageText(246926) & xCounter.ToString & StringTable.StringTable.GetMessageText(257816)
                     xCounter = xCounter + 1
                     WeekAdded = True
@@ -601,9 +610,9 @@ Public Class frmRGSales
             ColProps.WordWrap = True
             ColProps.WordWrapColWidth = MaxColWidth
 
-            ' WeekAdded reflects only the last day. If the last day did not add a week column, one
-            ' more is appended after the grand total.
-            If Not WeekAdded Then
+            ' WeekAdded reflects only the last day. In daily view, if the last day did not add a week
+            ' column, one more is appended after the grand total.
+            If Not WeekAdded And frmDates.DatePeriodType = 0 Then
                 LastWeekColName = StringTable.StringTable.GetMessageText(246926) & xCounter.ToString & StringTable.StringTable.GetMessageText(257816)
 
                 ColProps = GridActions.addColumn(LastWeekColName, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
@@ -626,6 +635,10 @@ Public Class frmRGSales
             GetData = mResultsTable
 
         Catch ex As Exception
+            CompilerShims.RosterHelpers.UnlockForm(Nothing, CurUser, True, False)
+            _comodLockForm.ForceReEnableControls(Nothing)
+            _comodFiles.GarviDex = SavedGarviDex
+            _comodFiles.Access = AccessCred
             Throw ex
         End Try
 
@@ -660,7 +673,7 @@ Public Class frmRGSales
         Dim Row12 As DataRow
 
         SearchStr = StringTable.StringTable.GetMessageText(579716) & ReportHelper.Squote(ReportHelper.EscapeSql(SiteName.Trim))
-        SearchStr = SearchStr & StringTable.StringTable.GetMessageText(579500) & ReportHelper.Squote(Dept.Trim)
+        SearchStr = SearchStr & StringTable.StringTable.GetMessageText(579500) & ReportHelper.Squote(ReportHelper.EscapeSql(Dept.Trim))
 
         FoundRows = mResultsTable.Select(SearchStr)
         Row6 = FoundRows(6)
