@@ -61,6 +61,7 @@ Public Class frmRGStaffSelection
                     Dim frmProgress As System.Windows.Forms.Form = New ProgressDlg("Initializing Staff List", LoadStaff, True)
                     Global.Helpers2.SkinModule.SkinFormAndFitScreen(frmProgress, True)
                     CType(frmProgress, ProgressDlg).ShowDialog()
+                    frmProgress.Dispose()
                 End If
                 UpdateNeeded = False
             End If
