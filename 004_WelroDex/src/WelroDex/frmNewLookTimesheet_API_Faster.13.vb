@@ -115,7 +115,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 
                 ' This always fills days 0 to 13, whether the timesheet is weekly or fortnightly.
                 For i As Integer = 0 To 13
-                    TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(_timesheet, Cloud.Session.modSession.Username, StaffAPI, New List(Of String)(), thisFromDate, i, oRoster, _clockTimesPayWeek, _bothClocks, False, False, c, GarviDex, SiteSettings, Groups.GetPayGroupAt(thisFromDate), Nothing)
+                    TimesheetUtilsv2_0.modAPITimesheetFillv2_0.UpdateDay(lookupTS, Cloud.Session.modSession.Username, StaffAPI, New List(Of String)(), thisFromDate, i, oRoster, _clockTimesPayWeek, _bothClocks, False, False, c, GarviDex, SiteSettings, Groups.GetPayGroupAt(thisFromDate), Nothing)
                 Next
 
                 _thisTimesheet = ShowFormCentered(Me, thisFromDate, True)
