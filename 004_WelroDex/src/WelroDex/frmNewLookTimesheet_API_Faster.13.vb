@@ -136,7 +136,9 @@ Partial Public Class frmNewLookTimesheet_API_Faster
             cachedStaff = App.RosterHelpers.CurrentStaff
         End If
 
-        ShowDialogOn(New frmNewLookViewTimesheetCal(cachedStaff, False, Cloud.Session.modSession.Username, LocOpts.ShowSurnameLast, oTS, thisFromDate, _isReadOnly), Me)
+        Using calendarView As New frmNewLookViewTimesheetCal(cachedStaff, False, Cloud.Session.modSession.Username, LocOpts.ShowSurnameLast, oTS, thisFromDate, _isReadOnly)
+            ShowDialogOn(calendarView, Me)
+        End Using
     End Sub
 
     Public Sub UpdateBrandTheme() Implements frmNewLookTimesheet_API.INewLookTimesheet.UpdateBrandTheme
