@@ -68,6 +68,12 @@ Public Class ReportTests
             Assert.Equal("20", Label(report, "lblSum"))
             Assert.Equal("5", Label(report, "lblavg"))
             Assert.Equal("4", Label(report, "lblTotRows"))
+
+            ' With the names selected too, all eight cells are counted and the four hours summed.
+            g.Select(g.Rows.Fixed, g.Cols("Employee").Index, g.Rows.Count - 1, g.Cols("Hours").Index)
+            Application.DoEvents()
+            Assert.Equal("8", Label(report, "lblcount"))
+            Assert.Equal("20", Label(report, "lblSum"))
         Finally
             report.Close()
             menu.Dispose()
