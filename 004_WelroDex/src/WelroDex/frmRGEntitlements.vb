@@ -48,9 +48,10 @@ Partial Public Class clsFormWrappers
                 Dim age As Integer = 0
                 If StaffItem.DOB.Set Then
                     If IsDate(StaffItem.DOB.Value.ToString) Then
-                        ' Whole days divided by 365, truncated: 10,000 days gives 27.39, so the
-                        ' age is 27.
-                        age = Int(DateDiff(DateInterval.Day, StaffItem.DOB.Value, Now) / 365)
+                        ' Age is counted in whole calendar years, so the day before the 20th birthday
+                        ' gives 19.
+                        age = Now.Year - StaffItem.DOB.Value.Year
+                        If StaffItem.DOB.Value.Date > Now.Date.AddYears(-age) Then age -= 1
                         dr(Global.StringTable.StringTable.GetMessageText(513696)) = StaffItem.DOB.Value
                     End If
                 End If
