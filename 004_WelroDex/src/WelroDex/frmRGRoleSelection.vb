@@ -48,6 +48,7 @@ Public Class frmRGRoleSelection
                 Dim formProgress As New ProgressDlg("Retrieving All Dept and Groups associated with the Selected Sites...", AddressOf LoadRole, True)
                 Helpers2.SkinModule.SkinFormAndFitScreen(formProgress, True)
                 formProgress.ShowDialog()
+                formProgress.Dispose()
             End If
 
         End Set
