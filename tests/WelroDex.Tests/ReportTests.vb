@@ -204,4 +204,25 @@ Public Class ReportTests
         Loop
     End Sub
 
+    ''' <summary>
+    ''' The multi-site timesheet report with a new page per person, roster shifts shown and totals
+    ''' displayed builds its table with one Shift column and one set of total columns.
+    ''' </summary>
+    <Fact>
+    Public Sub MultiSiteTimeSheet_NewPagePerPersonWithRosterShiftsAndTotalsBuildsItsTable()
+        Dim report As New frmRGMultiSiteTimeSheet
+        Try
+            For Each name In {"cbxNewPage", "chkShowRosterShifts", "chkDisplayAsTotals"}
+                CType(GetType(frmRGMultiSiteTimeSheet).GetProperty(name, All).GetValue(report), CheckBox).Checked = True
+            Next
+            report.MakeDataTable()
+            Dim table = CType(GetType(frmRGMultiSiteTimeSheet).GetField("ReportTable", All).GetValue(report), DataTable)
+            Assert.True(table.Columns.Contains("Shift"))
+            Assert.True(table.Columns.Contains("Total Hours"))
+            Assert.True(table.Columns.Contains("Total Wages"))
+        Finally
+            report.Dispose()
+        End Try
+    End Sub
+
 End Class
