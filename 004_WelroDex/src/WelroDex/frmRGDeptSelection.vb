@@ -44,6 +44,7 @@ Partial Public Class frmRGDeptSelection
             Dim pdlg As New ProgressDlg("Reading Department List", AddressOf LoadDept, True)
             Helpers2.SkinModule.SkinFormAndFitScreen(pdlg, True)
             pdlg.ShowDialog()
+            pdlg.Dispose()
         End Set
 
     End Property
