@@ -74,6 +74,7 @@ Partial Public Class frmRGBOOTReport
             Dim progressdlg As New ProgressDlg(LoadResString(518118), AddressOf LoadStaff, True)
             Helpers2.SkinModule.SkinFormAndFitScreen(progressdlg, True)
             progressdlg.ShowDialog()
+            progressdlg.Dispose()
         End Set
     End Property
 
