@@ -28,6 +28,7 @@ Public Class frmRGDeptListSelection
             Dim dlg As Form = New ProgressDlg("Loading Departments...", loader, True)
             Helpers2.SkinModule.SkinFormAndFitScreen(dlg, True)
             CType(dlg, ProgressDlg).ShowDialog()
+            dlg.Dispose()
         End Set
         Get
             Return _siteList
