@@ -320,7 +320,6 @@ Public Class frmPayLevelsByPayGroup
     Private Sub btnMoveLevelUp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnMoveLevelUp.Click
         Dim lvwItem As Object
         Dim I As System.Int32
-        Dim mPayLevel As clPayLevels.clLevel
 
         If lvwLevel.SelectedItems.Count = 0 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
@@ -331,7 +330,6 @@ Public Class frmPayLevelsByPayGroup
         ' The target is one place above. From the top the index is -1, so the item wraps to the
         ' end.
         I = lvwLevel.Items.IndexOf(CType(lvwItem, System.Windows.Forms.ListViewItem)) - 1
-        mPayLevel = CType(CType(lvwItem, System.Windows.Forms.ListViewItem).Tag, clPayLevels.clLevel)
 
         If I >= 0 And I < lvwLevel.Items.Count Then
             lvwLevel.Items.Remove(CType(lvwLevel.SelectedItems(0), System.Windows.Forms.ListViewItem))
@@ -347,7 +345,6 @@ Public Class frmPayLevelsByPayGroup
     Private Sub btnMoveLevelDown_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnMoveLevelDown.Click
         Dim lvwItem As Object
         Dim I As Integer
-        Dim mPayLevel As clPayLevels.clLevel
 
         If lvwLevel.SelectedItems.Count = 0 Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "", MsgBoxStyle.OkOnly, Nothing)
@@ -357,7 +354,6 @@ Public Class frmPayLevelsByPayGroup
 
         ' The target is one place below. From the bottom the item wraps to the top.
         I = lvwLevel.Items.IndexOf(CType(lvwItem, System.Windows.Forms.ListViewItem)) + 1
-        mPayLevel = CType(CType(lvwItem, System.Windows.Forms.ListViewItem).Tag, clPayLevels.clLevel)
 
         If I >= 0 And I < lvwLevel.Items.Count Then
             lvwLevel.Items.Remove(CType(lvwLevel.SelectedItems(0), System.Windows.Forms.ListViewItem))
