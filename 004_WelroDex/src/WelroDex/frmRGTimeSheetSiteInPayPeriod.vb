@@ -17,7 +17,6 @@ Public Class frmRGTimeSheetSiteInPayPeriod   ' Lists the sites due in the pay pe
     Private _colorSubmittedBack As Color = Color.LightGreen
     Private _colorOriginalBack As Color = Color.PaleVioletRed
     Public Event InfoChanged()
-    Private _colourSettings As clGarviDexSettings
 
     Public Sub New()
         InitializeComponent()
@@ -216,10 +215,9 @@ Public Class frmRGTimeSheetSiteInPayPeriod   ' Lists the sites due in the pay pe
         TimesheetStatus = Nothing
         If Not ListStatus(Me, CheckSeparateStores, TimesheetType.PAYROLL, myDateTime, TimesheetStatus, showMessages) Then Exit Sub
 
-        _colourSettings = settings
         itemCount = _lvwStores.Items.Count - 1
         For TimesheetCount = 0 To itemCount
-            SetStoreColour(_lvwStores.Items(TimesheetCount), tmpTmSt, TimesheetStatus)
+            SetStoreColour(_lvwStores.Items(TimesheetCount), tmpTmSt, TimesheetStatus, settings)
         Next
 
     End Sub
@@ -228,16 +226,16 @@ Public Class frmRGTimeSheetSiteInPayPeriod   ' Lists the sites due in the pay pe
     ''' A submitted PAYROLL timesheet (processed) wins over a submitted ORIGINAL one; neither gives
     ''' the unsubmitted colour. Entries match on the separate payroll site name, else the site name.
     ''' </summary>
-    Private Sub SetStoreColour(ByRef lvi As ListViewItem, ByVal tmpTmSt As TimesheetStatusList, ByVal TimesheetStatus As TimesheetStatusList)
+    Private Sub SetStoreColour(ByRef lvi As ListViewItem, ByVal tmpTmSt As TimesheetStatusList, ByVal TimesheetStatus As TimesheetStatusList, ByVal settings As clGarviDexSettings)
         Dim x As Integer
         Dim strTimesheetID As String
         Dim maxPayroll As Integer, maxOriginal As Integer
         Dim payrollCount As Integer, originalCount As Integer
 
         x = CInt(lvi.Tag)
-        strTimesheetID = _colourSettings.Sites(x).SeparatePayrollForMainSite
+        strTimesheetID = settings.Sites(x).SeparatePayrollForMainSite
         If strTimesheetID = "" Then
-            strTimesheetID = _colourSettings.Sites(x).SiteName
+            strTimesheetID = settings.Sites(x).SiteName
         End If
 
         maxPayroll = TimesheetStatus.Count - 1
