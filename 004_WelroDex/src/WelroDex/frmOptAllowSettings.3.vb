@@ -121,7 +121,7 @@ Namespace WelroDex
             For j As Integer = 0 To roles.Count - 1
                 ' Only the first role with a given name gets a row, so roles sharing a name share
                 ' one allowance row.
-                If mydt.Select("Role = '" & roles(j).Name.Replace("'", "''") & "'").Length <= 0 Then
+                If mydt.Select("Role = '" & Tools.EscapeSql(roles(j).Name) & "'").Length <= 0 Then
                     dr = mydt.NewRow
                     agencyName = roles(j).Name
                     Dim role As clGroups.clRole = roles(j)
