@@ -56,13 +56,12 @@ Partial Public Class frmPayroll_API
         End Select
 
         Dim Staff As ObsaTo.Core.StaffList = Nothing
-        Dim dtCompanyPeriodStart As Date, dtCompanyPeriodEnd As Date, dtThisWeekEnd As Date
+        Dim dtCompanyPeriodStart As Date, dtThisWeekEnd As Date
         Dim Weeksites As List(Of String)
 
         ' Taking the date part drops the time of day. The period is 14 days including both
         ' ends, so ending on the 14th starts on the 1st.
         dtCompanyPeriodStart = dtpEndingOn.Value.Date.AddDays(-13)
-        dtCompanyPeriodEnd = dtpEndingOn.Value.Date
         ' With a period starting on the 1st, this gives the 8th, the end of the first week.
         dtThisWeekEnd = dtCompanyPeriodStart.AddDays(7)
 
