@@ -117,8 +117,8 @@ Partial Public Class frmRGExcessiveLeave
                             ' key's roster period produce rows.
                             If thisendrosterdate.ToString("d/M/yy") = thisPeriod Then
                                 Dim thissplitlic As Boolean = False
-                                Dim roleFirst As clPeriod = Nothing
-                                Dim roleLast As clPeriod = Nothing
+                                Dim firstSplit As clPeriod = Nothing
+                                Dim lastSplit As clPeriod = Nothing
                                 For Each splt As clLeave.clSplit In LeaveEntry.Splits
                                     Dim spltRole As String = splt.Role.Trim()
                                     Dim spltStart As New TimeSpan(splt.Span.StartTime.Hour, splt.Span.StartTime.Minute, 0)
@@ -127,8 +127,8 @@ Partial Public Class frmRGExcessiveLeave
                                     If length < TimeSpan.Zero Then length = length.Add(TimeSpan.FromDays(1))
                                     Dim dblLength As Double = length.TotalMinutes
                                     If spltRole = thisRole Then
-                                        If Not thissplitlic Then roleFirst = splt.Span
-                                        roleLast = splt.Span
+                                        If Not thissplitlic Then firstSplit = splt.Span
+                                        lastSplit = splt.Span
                                         thissplitlic = True
                                         ' Only splits of thisRole are added, so the per-day hours
                                         ' exclude other selected roles.
@@ -147,8 +147,6 @@ Partial Public Class frmRGExcessiveLeave
                                     ' from its last. With splits 9:00-12:00 and 13:00-17:00, the row shows
                                     ' 9:00-17:00 but 7 hours, because the hours come from
                                     ' totalMins.
-                                    Dim firstSplit As clPeriod = roleFirst
-                                    Dim lastSplit As clPeriod = roleLast
                                     Dim startTime As TimeSpan = New TimeSpan(firstSplit.StartTime.Hour, firstSplit.StartTime.Minute, 0)
                                     Dim finishTime As TimeSpan = New TimeSpan(lastSplit.EndTime.Hour, lastSplit.EndTime.Minute, 0)
                                     AddRow(ThisSite.SiteName(), staffName, thisPerson.PayGroup, thisThisDept, Trim(thisRole), thisPayGroup, units, thisPeriod, thisdate, startTime, finishTime, totalMins / 60, thisStaffCode, ThisSite.SiteCode)
