@@ -888,14 +888,6 @@ Public Class frmRGRosterBudgetReport
                     m_tempDT.Rows.Add(trowSpreadTotals)
                 End If
 
-                If _comodFiles.GarviDex.FortnightlyRoster Then
-                    ' Fortnightly rosters toggle the week number between 1 and 2: a value above 1
-                    ' drops by one, and 1 rises to 2. The caller passes the result back in. Each
-                    ' roster week's set of columns follows its day offset. Weekly rosters always
-                    ' stay on week 1.
-                    intWeek -= If(intWeek > 1, 1, -1)
-                End If
-
                 ' ReDim without Preserve clears the array. That is why the first four sort fields
                 ' are filled only after the optional department field has been added.
                 Dim lstSortFields(3) As String
