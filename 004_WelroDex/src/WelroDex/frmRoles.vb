@@ -66,7 +66,7 @@ Public Class frmRoles
         grdRoles.usrRows.Clear()
         SetColumns()
 
-        If GarviDex.Custom.UsingExtendedRoleLength AndAlso AppSettings.ControlHelpers.CaptureInProgress Then
+        If GarviDex.Custom.UsingExtendedRoleLength Then
             cols = uctGrid.ConvertToColInfo(grdRoles.usrAdvanced)
             cols(0).Width = If(AppSettings.ControlHelpers.CaptureInProgress, 300, 200)
             grdRoles.usrAdvanced = uctGrid.ConvertFromColInfo(cols)
@@ -236,6 +236,7 @@ Public Class frmRoles
                 oAllowance = _oldUserSettings.Allowances(varAllowance)
                 oAllowance.Inactive = CBool(grdRoles(GridCol_Inactive, intRow).Value)
                 oAllowance.JobCode = CStr(grdRoles(1, intRow).Value)
+                oAllowance.ParallelJobCode = CStr(grdRoles(2, intRow).Value)
                 oAllowance.NoFlowToEndOfDay = False
 
                 ' Rows made with Create have no Tag, so their GPS fields are not set here. For
@@ -366,9 +367,9 @@ Public Class frmRoles
 
     Private Sub frmRoles_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' OK calls SaveData, which clears RoleChanged, so this prompt only appears after Cancel or
-        ' closing the window. Answering Yes saves.
+        ' closing the window. Answering No saves.
         If RoleChanged Then
-            If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "You have added/Deleted the New Roles or have Exited without Saving" + vbCrLf + "Are you sure you do not want to Save" + vbCrLf + "No Changes will will Be saved", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Nothing) = System.Windows.Forms.DialogResult.Yes Then
+            If MessageDialogs.MessageBoxCompat.ShowMessage(Me, "You have added/Deleted the New Roles or have Exited without Saving" + vbCrLf + "Are you sure you do not want to Save" + vbCrLf + "No Changes will will Be saved", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Nothing) = System.Windows.Forms.DialogResult.No Then
                 SaveData()
             End If
         End If
