@@ -46,7 +46,7 @@ Public Class frmSMSEnquiry
                     ' Converts the international form to the local one before the staff lookup,
                     ' e.g. 61412345678 becomes 0412345678.
                     If Mobile.StartsWith("614") Then
-                        Mobile = "0" & Mobile.Substring(3)
+                        Mobile = "0" & Mobile.Substring(2)
                     End If
                     'add in staff Id
 
