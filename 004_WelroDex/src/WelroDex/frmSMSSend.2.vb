@@ -42,6 +42,7 @@ Partial Public Class frmSMSSend
             If ForDate = #1/1/1900# Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(745580), MsgBoxStyle.OkOnly, Nothing)
                 Me.Close()
+                Exit Sub
             End If
             If _comodFiles.GarviDex.FortnightlyRoster Then
                 ' In a fortnightly roster this second-week date (ForDate + 7) is added before
@@ -82,10 +83,12 @@ Partial Public Class frmSMSSend
             If _comodFiles.GarviDex.Custom.singleDaySMSPublishing Then
                 ' The seven publish days run from the selected roster date, e.g. a roster on 3
                 ' March gives 3 to 9 March.
-                Dim weekStart As Date = Convert.ToDateTime(cboRoster.Text)
-                For m As Integer = 0 To 6
-                    cboPublishDate.Items.Add(Format(weekStart.AddDays(m), GetResourceObject(688938)))
-                Next
+                If cboRoster.Items.Count > 0 Then
+                    Dim weekStart As Date = Convert.ToDateTime(cboRoster.Text)
+                    For m As Integer = 0 To 6
+                        cboPublishDate.Items.Add(Format(weekStart.AddDays(m), GetResourceObject(688938)))
+                    Next
+                End If
                 If _comodFiles.GarviDex.Custom.singleDaySMSPublishing Then
                     AddHandler cboRoster.SelectedIndexChanged, AddressOf cboRoster_SelectedIndexChanged
                 End If
