@@ -77,7 +77,7 @@ Public Class frmSMS_API
             Dim sV As String
             If TypeOf e.Value Is String Then
                 sV = CStr(e.Value)
-                sV = sV.Replace("+", "").Replace("-", "").Replace(":", "").Replace("0", "").Trim
+                sV = sV.Replace("+", "").Replace("-", "").Replace(":", "").Trim
                 If sV = "" Then
                     e.Value = ""
                     Exit Sub
