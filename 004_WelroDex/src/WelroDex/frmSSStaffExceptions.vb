@@ -639,7 +639,7 @@ RestartProc:
 
                     OSBridaToStaff = StaffUpdates(SiteMapping.Sitecode).changedStaffList.Items(OSBridaToStaffIdx)
 
-                    If Not OSBridaToStaff.Sites.Contains(SiteMapping.Sitecode) Then
+                    If Not OSBridaToStaff.Sites.Contains(Site.Sitecode) Then
 
                         OSBridaToStaff.Sites.Add(Site.Sitecode)
 
@@ -711,10 +711,10 @@ RestartProc:
 
             Staff = ""
 
-            ' Single quotes are doubled so a name containing an apostrophe stays a valid
+            ' Single quotes are doubled so a code containing an apostrophe stays a valid
             ' DataTable.Select filter.
             FoundRows = CType(grdExceptions.Cols(clSimpleSalonStaffMappings.clExceptionInfo.clCols.BridaToEmployee).UserData,
-                                DataTable).Select(CStr("FullName = '" & Replace(CStr(FoundFullName & ""), "'", "''") & My.Resources.Squote))
+                                DataTable).Select(CStr("[" & My.Resources.SilkHeader & "] = '" & Replace(CStr(FoundFullName & ""), "'", "''") & My.Resources.Squote))
 
             If FoundRows.Length > 0 Then
 
@@ -733,7 +733,7 @@ RestartProc:
 
             End If
 
-            ' With no matching name, the new site code is cleared.
+            ' With no matching code, the new site code is cleared.
             r(clSimpleSalonStaffMappings.clExceptionInfo.clCols.NewSiteCode) = ""
             e.Cancel = True
 
