@@ -512,11 +512,11 @@ Public Class frmSales
 
         Catch ex As Exception
 
-            Cn.Close()
+            If Cn IsNot Nothing Then Cn.Close()
 
         End Try
 
-        Cn.Close()
+        If Cn IsNot Nothing Then Cn.Close()
 
         DataGrid1.DataSource = DT
 
@@ -814,7 +814,7 @@ Public Class frmSales
 
         End Try
 
-        If Cn.State = ConnectionState.Open Then
+        If Cn IsNot Nothing AndAlso Cn.State = ConnectionState.Open Then
 
             Cn.Close()
 
