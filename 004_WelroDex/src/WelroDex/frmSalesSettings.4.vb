@@ -19,7 +19,7 @@ Partial Public Class frmSalesSettings
     Else
       ' MYOB keeps the selected company file's property, named by a string-table entry, instead of
       ' the typed server name.
-      LocOpts.RalderexServerName = CStr(CallByName(cbCompanyFiles.SelectedItem, StringTable.StringTable.GetMessageText(29224), CallType.Get))
+      LocOpts.RalderexServerName = SelectedCompanyFileName()
     End If
     LocOpts.RalderexStoreCode = txtPharmacyCode.Text
     LocOpts.RalderexSettingsMoved = True
@@ -33,7 +33,7 @@ Partial Public Class frmSalesSettings
         .Credentials.Username = txtUsername.Text
         .Credentials.Password = txtPassword.Text
       Else
-        .ServerName = CStr(CallByName(cbCompanyFiles.SelectedItem, StringTable.StringTable.GetMessageText(29224), CallType.Get))
+        .ServerName = SelectedCompanyFileName()
       End If
 
       .StoreCode = Trim(txtPharmacyCode.Text)
@@ -67,6 +67,16 @@ Partial Public Class frmSalesSettings
     Me.Close()
 
   End Sub
+
+  Private Function SelectedCompanyFileName() As String
+    Dim lItem As Object = cbCompanyFiles.SelectedItem
+    If lItem Is Nothing Then
+      Return ""
+    ElseIf TypeOf lItem Is String Then
+      Return CStr(lItem)
+    End If
+    Return CStr(CallByName(lItem, StringTable.StringTable.GetMessageText(29224), CallType.Get))
+  End Function
 
   Private Sub LoadSettings(sender As Object, e As System.EventArgs)
 
