@@ -22,6 +22,7 @@ Partial Public Class frmSalesSettings
                 lbCurrentUnits.Items.Add(tmpCLDept.PosUnitsFor(uDept).Item(uCounter))
             Next
             lbCurrentUnits.PerformLayout()
+            ControlTools.ControlLayout.ResumeDrawing(lbCurrentUnits)
             tmpCLDept = Nothing
             cmb = cmbDepttoLink
             cmb.DataSource = Nothing
@@ -92,6 +93,7 @@ Partial Public Class frmSalesSettings
                 cmbDepttoLink.SelectedValue = tmpstring
             End If
             _initializing = False
+            RemoveHandler cmbDepttoLink.SelectedIndexChanged, AddressOf cmbDepttoLink_SelectedIndexChanged
             AddHandler cmbDepttoLink.SelectedIndexChanged, AddressOf cmbDepttoLink_SelectedIndexChanged
         End If
     End Sub
@@ -134,6 +136,7 @@ Partial Public Class frmSalesSettings
                 Me.Width = 888
             End If
             Me.PerformLayout()
+            ControlTools.ControlLayout.ResumeDrawing(Me)
         Else
             Me.pnldeptlinks.Visible = False
             If AppSettings.ControlHelpers.CaptureInProgress Then
