@@ -48,7 +48,7 @@ Partial Public Class frmSalesSettings
             Exit Sub
         End If
 
-        modMYOBAPI.SetLoginDetails(Me, _comodFiles.GarviDex.PayrollFormat, "", "", True, tmpMYOB.UseManualXeroAuth, tmpMYOB.EnableTimeout, tmpMYOB.RequestTimeoutSeconds, tmpMYOB.RemoteIPAddress)
+        modMYOBAPI.SetLoginDetails(Me, _comodFiles.GarviDex.PayrollFormat, strUserName, strPassword, True, tmpMYOB.UseManualXeroAuth, tmpMYOB.EnableTimeout, tmpMYOB.RequestTimeoutSeconds, tmpMYOB.RemoteIPAddress)
         tmpMYOB = Nothing
 
         ' On failure, companyFiles holds the text to show the user rather than a file list.
