@@ -192,11 +192,12 @@ Public Class frmSampleNewReport
 						AgeInYears = 0
 						If IsDate(Entry.DOB.ToString) Then
 							' DateDiff with DateInterval.Year counts calendar year boundaries
-							' crossed, not birthdays passed. Someone born in December, run in the
-							' January that follows, gets 1.
+							' crossed, so one is taken off while this year's birthday is still to come.
+							' Someone born in December, run in the January that follows, gets 0.
 							AgeInYears = CInt(DateDiff(DateInterval.Year, Entry.DOB, Now))
+							If DateAdd(DateInterval.Year, AgeInYears, Entry.DOB).Date > Now.Date Then AgeInYears -= 1
 						End If
-						row("Count") = AgeInYears
+						row("Count") = 1
 						row("Age") = AgeInYears
 
 						' TermDate stays DBNull when no termination date is set.
@@ -224,7 +225,7 @@ Public Class frmSampleNewReport
 			Next
 
 		Catch E As Exception
-
+			Throw
 		End Try
 
 		' Count is totalled per group and Age is averaged. Both are shown as whole numbers.
