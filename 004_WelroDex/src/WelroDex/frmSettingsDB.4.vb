@@ -532,7 +532,7 @@ Partial Public Class frmSettingsDB
         pnlCredentials.Visible = False
         bShowCredentials = False
         Select Case mPayrollFormat
-            Case enmPayrollFormat.MYOB, enmPayrollFormat.QUICKBOOKS, enmPayrollFormat.XERO_API, enmPayrollFormat.MYOB_CLOUD, enmPayrollFormat.RECKON_HOSTED, enmPayrollFormat.KEYPAY, enmPayrollFormat.MYOB_WEB_AUTH_ONCE, enmPayrollFormat.HR3, enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE, enmPayrollFormat.KEYPAY_TIMES, enmPayrollFormat.SAASU, enmPayrollFormat.VIEWPOINT
+            Case enmPayrollFormat.MYOB, enmPayrollFormat.QUICKBOOKS, enmPayrollFormat.XERO_API, enmPayrollFormat.MYOB_CLOUD, enmPayrollFormat.RECKON_HOSTED, enmPayrollFormat.KEYPAY, enmPayrollFormat.MYOB_WEB_AUTH_ONCE, enmPayrollFormat.HR3, enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE, enmPayrollFormat.KEYPAY_TIMES, enmPayrollFormat.SAASU, enmPayrollFormat.VIEWPOINT, enmPayrollFormat.RECKON_ONE, enmPayrollFormat.MYOB_ADVANCED_API
                 bShowCredentials = True
         End Select
         pnlCredentials.Visible = bShowCredentials
