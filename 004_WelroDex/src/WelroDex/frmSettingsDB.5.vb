@@ -50,9 +50,10 @@ Namespace WelroDex
                 ' up.
                 If fileIndex = -1 Then
                     item.SubItems.Add("")
-                    ' Xero and Taldetec cross-charging leave the pay group batch blank. Other
-                    ' formats show the site's batch.
-                    If _comodMain.UsingXero(mRunningParallel) OrElse mPayrollFormat = modEnums.enmPayrollFormat.TALDETEC_CROSS_CHARGING Then
+                    ' Xero, Taldetec cross-charging and MYOB Advanced leave the pay group batch
+                    ' blank here; MYOB Advanced shows it in its last cell below. Other formats
+                    ' show the site's batch.
+                    If _comodMain.UsingXero(mRunningParallel) OrElse mPayrollFormat = modEnums.enmPayrollFormat.TALDETEC_CROSS_CHARGING OrElse mPayrollFormat = modEnums.enmPayrollFormat.MYOB_ADVANCED_API Then
                         item.SubItems.Add("")
                     Else
                         item.SubItems.Add(_comodFiles.GarviDex.Sites(siteIndex).PayGroupBatch)
@@ -63,7 +64,7 @@ Namespace WelroDex
                         item.SubItems.Add("")
                     ElseIf mPayrollFormat = modEnums.enmPayrollFormat.MYOB_ADVANCED_API Then
                         item.SubItems.Add("")
-                        item.SubItems.Add("")
+                        item.SubItems.Add(If(_comodMain.UsingXero(mRunningParallel), "", _comodFiles.GarviDex.Sites(siteIndex).PayGroupBatch))
                     End If
                 Else
                     With existing.CompanyFiles(fileIndex)
@@ -154,7 +155,9 @@ Namespace WelroDex
             ' returns Nothing and the call throws. The catch then leaves the list without registry
             ' entries.
             Try
-                valueNames = My.Computer.Registry.LocalMachine.OpenSubKey(CStr(LookUpById(394154)), False).GetValueNames()
+                Using driverKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(CStr(LookUpById(394154)), False)
+                    valueNames = driverKey.GetValueNames()
+                End Using
                 For i As Integer = 0 To valueNames.Length - 1
                     cboDriver.Items.Add(valueNames(i))
                 Next
