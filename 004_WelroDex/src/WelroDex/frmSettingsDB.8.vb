@@ -106,7 +106,8 @@ Partial Public Class frmSettingsDB
             sName = ""
         End Try
         ' The first listed file is kept unless a batch match below replaces it.
-        sCompanyFile = lvwFiles.Items(0).SubItems(1).Text
+        sCompanyFile = ""
+        If lvwFiles.Items.Count > 0 Then sCompanyFile = lvwFiles.Items(0).SubItems(1).Text
 
         If _comodFiles.GarviDex.UsePayGroupBatches AndAlso _comodFiles.GarviDex.MYOBByBatch Then
             Dim saBatches As List(Of String)
@@ -161,11 +162,12 @@ Partial Public Class frmSettingsDB
 
             Dim sCompany As String = ""
             Dim oAdvanced As clGlobalSettings.MyobSettings.clMYOBAdvanced = Nothing
-            ' The site name changes to the chosen site only when no company can be resolved.
+            ' The site name changes to the chosen site once its company is resolved.
             If Not DialogLauncher.PayrollDatabaseFactory.TryResolveMyobCompany(Me, mMappings.MYOB, _comodFiles.GarviDex.Sites(CInt(frmSites.retChoiceKey)).SiteName, sCompanyFile, sCompany, False, False, oAdvanced) Then
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(LookUpById(394592)) & frmSites.retChoice & StringTable.StringTable.GetMessageText(17374), MsgBoxStyle.OkOnly, Nothing)
-                sName = _comodFiles.GarviDex.Sites(CInt(frmSites.retChoiceKey)).SiteName
+                Return
             End If
+            sName = _comodFiles.GarviDex.Sites(CInt(frmSites.retChoiceKey)).SiteName
         End If
 
         ' Credentials are read or prompted again here, apart from any prompt shown during
