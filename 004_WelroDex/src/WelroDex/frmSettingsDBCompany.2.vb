@@ -35,8 +35,6 @@ Partial Public Class frmSettingsDBCompany
 
     Dim IsCloudSession As Boolean = False
 
-    Dim SettingsMYOB As clGlobalSettings.MyobSettings
-
     Dim _jobNumberValue As String = "Xero"
     ''' <summary>Caption of the authorise button while a Xero file is linked; clicking it unlinks.</summary>
     Dim _xeroUnlinkText As String = "Unlink Xero"
@@ -59,7 +57,7 @@ Partial Public Class frmSettingsDBCompany
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
 
-        If Not ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then Initialise(RunningParallel, PayrollFormat, SettingsMYOB, Store, FileName, JobNumber, URL, authStoreID, authSecret, ReckonLinkedText, MYOBCloudDBList, UsingServerEdition, SiteName)
+        If Not ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then Initialise(RunningParallel, PayrollFormat, Mappings, Store, FileName, JobNumber, URL, authStoreID, authSecret, ReckonLinkedText, MYOBCloudDBList, UsingServerEdition, SiteName)
 
     End Sub
 
