@@ -61,6 +61,8 @@ Partial Public Class frmSettingsDBCompany
 
         Catch ex As Exception
 
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, ex.Message, MsgBoxStyle.OkOnly, Nothing)
+
         Finally
 
             Me.Cursor = Cursors.Default
