@@ -92,6 +92,7 @@ Partial Public Class frmSettingsDBCompany
                 width = newWidth
             End If
         Next
+        g.Dispose()
         senderComboBox.DropDownWidth = width
     End Sub
 
