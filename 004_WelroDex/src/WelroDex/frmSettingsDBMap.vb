@@ -563,8 +563,8 @@ Public Class frmSettingsDBMap
         Dim AccrualText As String
 
         ' miPayGroupIndex stays -1 until AddGroupColumns finds a group. With no pay group there
-        ' are no pay category rows to keep. In accrual-only mode just the accrual rows are
-        ' appended, keyed by site name, an empty batch name for the zero payroll format, or
+        ' are no pay category rows to keep. In accrual-only mode just the accrual rows replace their
+        ' old entries, keyed by site name, an empty batch name for the zero payroll format, or
         ' msBatch.
         If miPayGroupIndex = -1 Then
             'Enterprise Only....
@@ -572,6 +572,11 @@ Public Class frmSettingsDBMap
                 If IncludeAccruals Then
                     For R = 0 To Me.grdAccruals.usrRows.Count - 1
                         AccrualText = CStr(Me.grdAccruals(1, R).Value)
+                        For M = mMYOBAccrualMappings.Count - 1 To 0 Step -1
+                            If mMYOBAccrualMappings(M).AccrualName = CStr(Me.grdAccruals.usrRows(R).Tag) AndAlso mMYOBAccrualMappings(M).Batch = If(_comodFiles.GarviDex.MYOBBySite, msSiteName, If(mPayrollFormat = 0, "", msBatch)) Then
+                                mMYOBAccrualMappings.RemoveAt(M)
+                            End If
+                        Next M
                         If _comodFiles.GarviDex.MYOBBySite Then
                             mMYOBAccrualMappings.Add(New clGlobalSettings.MyobSettings.clAccrualMapping(msSiteName, CStr(Me.grdAccruals.usrRows(R).Tag), AccrualText))
                         ElseIf mPayrollFormat = 0 Then
@@ -615,7 +620,7 @@ Public Class frmSettingsDBMap
                     If Not Names.Contains(mMYOBAccrualMappings(M).Batch) Then
                         mMYOBAccrualMappings.RemoveAt(M)
                     ElseIf IncludeAccruals Then
-                        If mMYOBAccrualMappings(M).Batch = msBatch Then
+                        If mMYOBAccrualMappings(M).Batch = If(_comodFiles.GarviDex.MYOBBySite, msSiteName, msBatch) Then
                             mMYOBAccrualMappings.RemoveAt(M)
                         End If
                     End If
