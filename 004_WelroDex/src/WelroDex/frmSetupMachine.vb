@@ -43,7 +43,7 @@ Public Class frmSetupMachine
     If _comodFiles.LocOpts.LastUsername <> "" Then
       'Show Log-in details that were last typed in
       For lngIndex = 0 To _comodFiles.LocOpts.APILogins.Count - 1
-        If _comodFiles.LocOpts.APILogins.Item(lngIndex).DisplayName = _comodFiles.LocOpts.LastUsername Then
+        If _comodFiles.LocOpts.APILogins.Item(lngIndex).Email = _comodFiles.LocOpts.LastUsername OrElse _comodFiles.LocOpts.APILogins.Item(lngIndex).DisplayName = _comodFiles.LocOpts.LastUsername Then
           Me.txtDisplayName.Text = _comodFiles.LocOpts.APILogins.Item(lngIndex).DisplayName
           Me.txtEmail.Text = _comodFiles.LocOpts.APILogins.Item(lngIndex).Email
           Exit For
@@ -179,8 +179,8 @@ Public Class frmSetupMachine
     sEmail = Me.txtEmail.Text.Trim.ToLower
     If Not CheckEmailAddress(sEmail, False) Then
       MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(229228), MsgBoxStyle.OkOnly, Nothing)
-      Me.txtDisplayName.Focus()
-      Me.txtDisplayName.SelectAll()
+      Me.txtEmail.Focus()
+      Me.txtEmail.SelectAll()
       Exit Sub
     End If
 
@@ -232,9 +232,10 @@ Public Class frmSetupMachine
       If gsLastMFATokenWasFor <> lsMFAUser Then
         lsToken = If(_comodFiles.AppCredentials IsNot Nothing, _comodFiles.AppCredentials(lsMFAUser).Token, "")
         If lsToken = "" Then
-          Dim loMFA As New frmNewLookMFA(lsMFAUser, lsMFAKey, False)
-          loMFA.ShowDialog(Me)
-          If loMFA.retCancelled Then Exit Sub
+          Using loMFA As New frmNewLookMFA(lsMFAUser, lsMFAKey, False)
+            loMFA.ShowDialog(Me)
+            If loMFA.retCancelled Then Exit Sub
+          End Using
           ' This is recorded so that going back and pressing Next again for the same user does not
           ' ask for MFA a second time.
           gsLastMFATokenWasFor = lsMFAUser
@@ -243,9 +244,10 @@ Public Class frmSetupMachine
         End If
       End If
     ElseIf lbMFASetup AndAlso Not lbMFA Then
-      Dim loMFASetup As New frmNewLookMFASetup(lsMFAUser, lsMFAKey)
-      loMFASetup.ShowDialog(Me)
-      If loMFASetup.retCancelled Then Exit Sub
+      Using loMFASetup As New frmNewLookMFASetup(lsMFAUser, lsMFAKey)
+        loMFASetup.ShowDialog(Me)
+        If loMFASetup.retCancelled Then Exit Sub
+      End Using
     End If
 
     ' Only END_USER accounts may register a new location; every other user type is moved onto
@@ -275,14 +277,18 @@ Public Class frmSetupMachine
       lngSelected = -1
       If ControlHelpers.CaptureInProgress Then
         loNewSelect = New frmNewLookSelectSite(loSites)
-        loNewSelect.ShowDialog(Me)
-        If loNewSelect.retCancelled Then Exit Sub
-        lngSelected = loNewSelect.retIndex
+        Using loNewSelect
+          loNewSelect.ShowDialog(Me)
+          If loNewSelect.retCancelled Then Exit Sub
+          lngSelected = loNewSelect.retIndex
+        End Using
       Else
         loSelect = New frmSelectSite(loSites)
-        loSelect.ShowDialog(Me)
-        If loSelect.retCancelled Then Exit Sub
-        lngSelected = loSelect.retIndex
+        Using loSelect
+          loSelect.ShowDialog(Me)
+          If loSelect.retCancelled Then Exit Sub
+          lngSelected = loSelect.retIndex
+        End Using
       End If
 
       ' Extra sites are numbered lngS + 1 so that 0 means the main login, and Sites(lngSelected -
@@ -314,6 +320,8 @@ Public Class frmSetupMachine
     ' With no locations listed, reinstall cannot be completed, so it is disabled.
     If Me.cboExist.Items.Count = 0 Then
       optReinstall.Enabled = False
+    Else
+      optReinstall.Enabled = True
     End If
 
     ' Non-END_USER users cannot use the new-location option, so the first location is preselected
