@@ -65,7 +65,7 @@ Partial Public Class frmSimpleSalonIntegration
             _comodFiles.GarviDex = Garvidex_Old
         Next
 
-        Stop
+        If System.Diagnostics.Debugger.IsAttached Then Stop
     End Sub
 
     ''' <summary>
@@ -93,6 +93,7 @@ Partial Public Class frmSimpleSalonIntegration
         Dim Garvidex_Old = _comodMain.Clone(_comodFiles.GarviDex)
         Dim ResObj = (New SimpleSalonAPI(s, credentials)).getSSRosterTypesList(False)
         If TypeOf ResObj Is SimpleSalonAPI.SSError Then
+            _comodFiles.GarviDex = Garvidex_Old
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & CType(ResObj, SimpleSalonAPI.SSError).NiceMessage(), MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
         End If
@@ -116,6 +117,9 @@ Partial Public Class frmSimpleSalonIntegration
             s1.Add(r.Name)
         Next
 
+        For i As Integer = fpRosterTypes.Controls.Count - 1 To 0 Step -1
+            fpRosterTypes.Controls(i).Dispose()
+        Next
         fpRosterTypes.Controls.Clear()
         Dim rosterTypes As SimpleSalonAPI.RosterTypesList = CType(ResObj, SimpleSalonAPI.RosterTypesList)
 
