@@ -196,7 +196,7 @@ Namespace WelroDex
                                 End If
 
                                 If RImport(StringResources2.StringTable.GetMessageText(597858)) <> "" Then
-                                    RImport(CStr(GetIndexedValue(597858))) = GetIndexedValue(21468)
+                                    RImport(CStr(GetIndexedValue(597858))) &= CStr(GetIndexedValue(21468))
                                 End If
                                 ' Each shift adds its local start and end times to the day's text.
                                 RImport(CStr(GetIndexedValue(597858))) &= RStart.ToString(CStr(GetIndexedValue(670682)))
