@@ -161,7 +161,7 @@ Partial Public Class frmSimpleSalonIntegration
                             ' The operator column keeps a dot-separated list of "Company -
                             ' OperatorId" records. For example, "" becomes "A - 7", then "A - 7.B
                             ' - 9". A record already present is not added again.
-                            If Not row(StaffListsMatching.col_Name_OperatorId).ToString().Contains(record) Then
+                            If Not ("." & row(StaffListsMatching.col_Name_OperatorId).ToString() & ".").Contains("." & record & ".") Then
                                 If row(StaffListsMatching.col_Name_OperatorId) <> "" Then
                                     row(StaffListsMatching.col_Name_OperatorId) &= "."
                                 End If
