@@ -180,8 +180,11 @@ Partial Public Class frmSimpleSalonIntegration
         Dim u As String = Username
         If K IsNot Nothing Then
             chkUseDomeCred.Checked = K.UseMasterSiteAuthentication
-            ' This requires the master site to hold at least one company ID.
-            txtDomeId.Text = K.CompanyIDs(0)
+            If K.CompanyIDs.Count = 0 Then
+                K.CompanyIDs = BridaToSync.RosterSync2.GetLookupValues(K.SiteCode)
+            End If
+            ' The box stays empty when the master site still has no company ID.
+            txtDomeId.Text = If(K.CompanyIDs.Count > 0, K.CompanyIDs(0), "")
             txtDomeUsername.Text = K.UserName
             txtDomePassword.Text = K.Password
             HasMasterInfo = True
@@ -279,7 +282,7 @@ Partial Public Class frmSimpleSalonIntegration
         If _siteMapping.Initialised = False Then
             Exit Sub
         End If
-        If _siteMapping.Loading = False Then
+        If _siteMapping.Loading = True Then
             Exit Sub
         End If
         ' Editing is allowed only in data rows, never in column 0, and only in columns marked
