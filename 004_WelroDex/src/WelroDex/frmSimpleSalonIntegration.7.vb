@@ -124,6 +124,7 @@ Partial Public Class frmSimpleSalonIntegration
         Dim ExtStaffPos As Integer
         Dim StaffNameCol As Integer
         Dim PartialNameCol As Integer
+        Dim MatchCol As Integer
 
         ErrMsg = Global.StringTable.StringTable.GetMessageText(670302)
         ' Answering No keeps existing links. Rows already flagged as matched are then skipped
@@ -164,12 +165,14 @@ Partial Public Class frmSimpleSalonIntegration
                     StaffNameCol = Me.grdExtIntStaff.Cols(StaffListsMatching.col_Name_STAFFNAME).Index
                     PartialNameCol = Me.grdExtIntStaff.Cols(StaffListsMatching.col_Name_PARTIALSTAFFNAME).Index
 
+                    MatchCol = StaffNameCol
                     ' Arguments are start row 1, a case-insensitive whole-cell match, and no wrap.
                     ExtStaffPos = Me.grdExtIntStaff.FindRow(ExtIntStaffMatchText, 1, StaffNameCol, False, True, False)
                     ' If the full name is not found, the search retries on the partial-name column
                     ' with the same prefix.
                     If ExtStaffPos < 0 Then
                         ExtIntStaffMatchText = FoundBridaToSSCompanyCodes(CompanyIdx) & Global.StringTable.StringTable.GetMessageText(24932) & PartialStaffName
+                        MatchCol = PartialNameCol
                         ExtStaffPos = Me.grdExtIntStaff.FindRow(ExtIntStaffMatchText, 1, PartialNameCol, False, True, False)
                     End If
 
@@ -180,7 +183,7 @@ Partial Public Class frmSimpleSalonIntegration
                         If Me.grdExtIntStaff(ExtStaffPos, StaffListsMatching.col_Name_SITECODE) = BridaToSiteCode AndAlso FoundBridaToSSCompanyCodes(CompanyIdx) = FoundOperators(0).CompanyIDOrSiteCode AndAlso Me.grdExtIntStaff(ExtStaffPos, StaffListsMatching.col_Name_SSCOMPANY) = FoundBridaToSSCompanyCodes(CompanyIdx) Then
                             Exit Do
                         End If
-                        ExtStaffPos = Me.grdExtIntStaff.FindRow(StaffName, ExtStaffPos + 1, StaffNameCol, False, True, False)
+                        ExtStaffPos = Me.grdExtIntStaff.FindRow(ExtIntStaffMatchText, ExtStaffPos + 1, MatchCol, False, True, False)
                     Loop
 
                     If ExtStaffPos > 0 Then
