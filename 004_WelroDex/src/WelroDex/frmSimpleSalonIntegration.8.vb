@@ -191,7 +191,7 @@ Partial Public Class frmSimpleSalonIntegration
             If grdBridaToStaff.Rows(newRow).Node.Children > 0 Then
                 childNode = grdBridaToStaff.Rows(newRow).Node.FirstChild
             Else
-                newRow = If(newRow >= grdBridaToStaff.Rows.Count, newRow, newRow + 1)
+                newRow = If(newRow >= grdBridaToStaff.Rows.Count - 1, newRow, newRow + 1)
                 strSiteCode = grdBridaToStaff.Rows(newRow).Item(StaffListsMatching.col_Name_SITECODE)
             End If
         Else
