@@ -35,9 +35,6 @@ Partial Public Class frmSimpleSalonIntegration
 
         rosterBySite = BridaToSync.RosterSync2.BuildRosterBySite(siteCode, wlDateFrom, ssErrors, Nothing, Nothing)
 
-        Stop
-        Stop
-
         rosterData.Rows.Clear()
 
         Dim roserKeyStaff As String
