@@ -195,8 +195,8 @@ Partial Public Class frmSportalLeaveRequestRestrictions
                     ' and the first matching row is taken.
                     FromRows = LeaveActionCodesDt.Select(StringResources2.StringTable.GetMessageText(495898) & FromKey & StringResources2.StringTable.GetMessageText(32296))
                     ToRows = LeaveActionCodesDt.Select(StringResources2.StringTable.GetMessageText(495898) & ToKey & StringResources2.StringTable.GetMessageText(32296))
-                    NewRw(StringResources2.StringTable.GetMessageText(799772)) = FromRows(0)(StringResources2.StringTable.GetMessageText(795574))
-                    NewRw(StringResources2.StringTable.GetMessageText(799826)) = ToRows(0)(StringResources2.StringTable.GetMessageText(795574))
+                    If FromRows.Length <> 0 Then NewRw(StringResources2.StringTable.GetMessageText(799772)) = FromRows(0)(StringResources2.StringTable.GetMessageText(795574))
+                    If ToRows.Length <> 0 Then NewRw(StringResources2.StringTable.GetMessageText(799826)) = ToRows(0)(StringResources2.StringTable.GetMessageText(795574))
                     NewRw(StringResources2.StringTable.GetMessageText(799696)) = modSportal_SharedClasses.YNToBool(CStr(RowItem(StringResources2.StringTable.GetMessageText(799918))))
                     NewRw(StringResources2.StringTable.GetMessageText(799732)) = RowItem(StringResources2.StringTable.GetMessageText(799968))
                     NewRw(StringResources2.StringTable.GetMessageText(87864)) = RowItem(StringResources2.StringTable.GetMessageText(87864))
