@@ -353,7 +353,7 @@ Partial Public Class frmStaffEdit_API
             If mbIsNonPayroll AndAlso mbEntReq Then
                 Dim lstNotAllowed As New List(Of String)
                 For i As Integer = 0 To lvwEntitlements.Items.Count - 1
-                    If lvwEntitlements.Items(i).Checked Then
+                    If Not lvwEntitlements.Items(i).Checked Then
                         lstNotAllowed.Add(CStr(lvwEntitlements.Items(i).Tag))
                     End If
                 Next
