@@ -55,6 +55,7 @@ Partial Public Class frmStaffEdit_API
             If Not RosterSync.RosterUploader.ExportStaffRoster(sFlareId, sError, a.Surname, a.FirstName, a.Email,
                                                                If(a.DOB.Set, Format(a.DOB.Value, ""), Nothing),
                                                                If(a.StartDate.Set, Format(a.StartDate.Value, ""), Nothing)) Then
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, sError, MsgBoxStyle.OkOnly, Nothing)
                 Return False
             End If
             ' The export returns the id as text. CLng raises an exception if it is not numeric.
