@@ -12,7 +12,6 @@ Partial Public Class frmStaffEdit_API
         Dim MemName As String
 
         If _comodFiles.GarviDex.CentralisedPayrollBureau Then Site = CStr(mOrig.Sites(0))
-        Site = CStr(mOrig.Sites(0))
         ' When the site matches message 25274, the session user name is printed instead.
         If Site = StringTable.StringTable.GetMessageText(25274) Then Site = modSession.Username
         ' Gives "Surname, FirstName" unless ShowSurnameLast is set.
@@ -175,6 +174,7 @@ Partial Public Class frmStaffEdit_API
             cWidth = newWidth
 SkipUpdatingWidth:
         Next
+        g.Dispose()
         cmbzbox.DropDownWidth = cWidth
 
     End Sub
