@@ -48,7 +48,7 @@ Partial Public Class frmStaffEdit_API
         Dim strNumberOnly As String
 
         strNumberOnly = instring.Replace(" ", "").Replace("(", "").Replace(")", "").Replace(StringTable.StringTable.GetMessageText(4832), "").Trim
-        Dim num As Integer = 0
+        Dim num As Long = 0
         Try
             num = CLng(strNumberOnly)
         Catch
@@ -86,7 +86,9 @@ Partial Public Class frmStaffEdit_API
         Dim DayHrs As clGarviDexSettings.clBusHours
         Dim Sun As Date
 
-        Me.pnlLeaveStrips.Controls.Clear()
+        Do While Me.pnlLeaveStrips.Controls.Count > 0
+            Me.pnlLeaveStrips.Controls(0).Dispose()
+        Loop
         ' Leaves 220 pixels for the date labels on the left and the totals on the right: with a
         ' width of 800 the strips are 580 wide and each total sits from 710 to 760.
         RowCount = pnlLeaveStrips.Width - 220
