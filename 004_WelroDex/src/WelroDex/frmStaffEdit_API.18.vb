@@ -87,10 +87,10 @@ Partial Public Class frmStaffEdit_API
 
         start_date = dtpStartTemplateFrom.Value.AddDays(-7)
 
-        ' Dates are compared as formatted strings so the time of day is ignored. This walks back a
-        ' day at a time to the first timesheet start date.
+        ' Dates are compared as formatted strings so the time of day is ignored. This walks back or
+        ' forward a day at a time to the first timesheet start date.
         Do Until start_date.ToString("dd/MM/yyyy") = _comodFiles.SiteSettings.StartDateOfFirstTimesheet.ToString("dd/MM/yyyy")
-            start_date = start_date.AddDays(-1)
+            start_date = start_date.AddDays(If(start_date < _comodFiles.SiteSettings.StartDateOfFirstTimesheet, 1, -1))
         Loop
 
         ' Week N starts N*7 days after that date, so week 2 starts 14 days later.
