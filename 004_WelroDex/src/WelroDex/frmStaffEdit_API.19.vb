@@ -63,6 +63,7 @@ Partial Public Class frmStaffEdit_API
         If frm.retMessagesSent = 1 Then
             MessageBoxCompat.ShowMessage(Me, "Your email has been sent to " & e2email & StringTable.StringTable.GetMessageText(17374), MsgBoxStyle.OkOnly, Nothing)
         End If
+        frm.Dispose()
 
     End Sub
 
@@ -134,6 +135,7 @@ Partial Public Class frmStaffEdit_API
                 If txtEmail.Text = "" Then
                     MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(431458), MsgBoxStyle.OkOnly, Nothing)
                     chkNewMobileApp(False) = False
+                    Exit Sub
                 Else
                     ' Credentials are generated on every check: the username is the lower-cased
                     ' email and the password is a new GUID.
@@ -142,7 +144,7 @@ Partial Public Class frmStaffEdit_API
                     txtMobilePassword.Text = Guid.NewGuid.ToString
                 End If
 
-                ' This runs even after the email check above has failed, so it can show a second
+                ' This runs only after the email check above has passed, so it shows at most one
                 ' message for the same click.
                 If Not siteMatch Then
                     strMess = StringTable.StringTable.GetMessageText(431634)
@@ -255,6 +257,7 @@ Partial Public Class frmStaffEdit_API
             frm.pnlReview.Visible = False
             SkinModule.SkinFormAndFitScreen(frm, True)
             frm.ShowDialog(Me)
+            frm.Dispose()
 
         End If
 
