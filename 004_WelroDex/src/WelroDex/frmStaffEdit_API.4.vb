@@ -883,7 +883,7 @@ Partial Public Class frmStaffEdit_API
         End If
 
         If mbCanEditStaffExt Then
-            If mStandardShifts.Count > 0 Then
+            If mStandardShifts IsNot Nothing AndAlso mStandardShifts.Count > 0 Then
                 ClearComboItems(DirectCast(GetTemplateNameComboBox(Me), ComboBox).Items)
                 For iTemplate = 0 To GetShiftTemplateCount(mStandardShifts) - 1
                     ' Week 0 is stored as week 1, so every template listed has a week number of at
@@ -896,6 +896,9 @@ Partial Public Class frmStaffEdit_API
             Else
                 ' With no templates, one empty ShiftTemplate is added, so the list is never empty
                 ' after this point.
+                If mStandardShifts Is Nothing Then
+                    mStandardShifts = New List(Of ShiftTemplate)()
+                End If
                 mStandardShifts.Add(New ShiftTemplate())
             End If
 
