@@ -117,7 +117,7 @@ Partial Public Class frmStaffEdit_API
                             If pCol.IsOpt Then
                                 bFound = False
                                 For iItem = 0 To CType(GetEntitlementsListView(Me), ListView).CheckedItems.Count - 1
-                                    If CType(GetEntitlementsListView(Me), ListView).Items(iItem).Tag = s Then
+                                    If CType(GetEntitlementsListView(Me), ListView).CheckedItems(iItem).Tag = s Then
                                         bFound = True
                                     End If
                                 Next
