@@ -125,7 +125,7 @@ Partial Public Class frmStaffEdit_API
                             eBasis = mpayUse.Groups.Item(iGroup).Accruals.Item(iAccrualIndex).Basis
                             Select Case eBasis
                                 ' This pass treats three bases as weeks-per-year; the second pass
-                                ' below checks only the first two.
+                                ' below checks the same three.
                                 Case modEnums.enmAccrualBasis.accrue_weeks_per_year_worked, modEnums.enmAccrualBasis.accrue_fixed_weeks_per_year_worked, modEnums.enmAccrualBasis.nz_accrue_fixed_weeks_per_year_worked
                                     bForWeeksPerYear = True
                             End Select
@@ -163,7 +163,7 @@ Partial Public Class frmStaffEdit_API
                             bWeeksBasis = False
                             eItemBasis = mpayUse.Groups.Item(iGroup).Accruals.Item(iStaffAccrual).Basis
                             Select Case eItemBasis
-                                Case modEnums.enmAccrualBasis.accrue_weeks_per_year_worked, modEnums.enmAccrualBasis.accrue_fixed_weeks_per_year_worked
+                                Case modEnums.enmAccrualBasis.accrue_weeks_per_year_worked, modEnums.enmAccrualBasis.accrue_fixed_weeks_per_year_worked, modEnums.enmAccrualBasis.nz_accrue_fixed_weeks_per_year_worked
                                     bWeeksBasis = True
                             End Select
 
