@@ -163,7 +163,7 @@ Partial Public Class frmStaffEdit_API
             chkMobile.Visible = True
             chkNewMobileApp.Visible = False
 
-            If bSiteEnabled Then
+            If Not bSiteEnabled Then
 
                 _lblRequirePortal.Visible = True
 
