@@ -132,7 +132,7 @@ Partial Public Class frmStaffSelect_API
                     Dim siteAvailStart As Date = CDate(siteAvail.StartDate.ToShortDateString())
                     Dim siteAvailEnd As Date = CDate(siteAvail.EndDate.ToShortDateString())
 
-                    If siteAvail.StaffCode = staffMember.Code Then
+                    If siteAvail.StaffCode = siteStaffCode Then
 
                         If siteAvailStart > CurrentDay OrElse siteAvailEnd < CurrentDay Then Continue For
 
