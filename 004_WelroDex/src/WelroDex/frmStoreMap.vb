@@ -149,6 +149,7 @@ Public Class frmStoreMap
         End If
 
         frmStoreMapEdit.ShowDialog(Me)
+        frmStoreMapEdit.Dispose()
     End Sub
 
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
@@ -169,6 +170,7 @@ Public Class frmStoreMap
         End If
 
         frmMap.ShowDialog(Me)
+        frmMap.Dispose()
 
     End Sub
 
@@ -278,7 +280,7 @@ Public Class frmStoreMap
             c1fg.AutoSizeCols()
 
             Dim SaveFIleDialog As New SaveFileDialog
-            SaveFIleDialog.FileName = "BridaTo EmpNo Mappings Export.xlsx"
+            SaveFIleDialog.FileName = "BridaTo EmpNo Mappings Export.csv"
             ' Cancelling the save dialog ends the export without a message.
             If SaveFIleDialog.ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
             Try
