@@ -159,8 +159,8 @@ Public Class frmSurveyPrint
                 .Tree.Style = TreeStyleFlags.Simple
                 ' Each AggregateEnum.None subtotal adds header rows only. Levels 1 to 3 group on
                 ' columns 0 to 2, which are QGroup, ResponseDate and StaffName.
-                .Subtotal(AggregateEnum.None, 1, 0, 0, "StaffName: {0}")
-                .Subtotal(AggregateEnum.None, 2, 1, 1, "StaffName: {0}")
+                .Subtotal(AggregateEnum.None, 1, 0, 0, "Survey: {0}")
+                .Subtotal(AggregateEnum.None, 2, 1, 1, "Date: {0}")
                 .Subtotal(AggregateEnum.None, 3, 2, 2, "StaffName: {0}")
                 .AutoSizeCols()
                 .Tree.Show(1)
