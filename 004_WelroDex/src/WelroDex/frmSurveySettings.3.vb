@@ -112,7 +112,7 @@ Partial Public Class frmSurveySettings
         End If
 
         cmbWhenToShowSurvey.SelectedIndex = 0
-        If CDbl(id) = -2 Then Exit Sub
+        If id = "-2" Then Exit Sub
 
         If lSurveys.SurveyList.ContainsKey(id) Then
             LoadQuestionsForSurvey(id)
