@@ -43,7 +43,7 @@ Partial Public Class frmSurveySettings
             Exit Sub
         End If
 
-        If _currentSurvey.StartDate > GetEndDate(_currentSurvey) Then
+        If dtFromDate.Value.Date > dtToDate.Value.Date Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(611762), MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
         End If
@@ -135,11 +135,13 @@ Partial Public Class frmSurveySettings
         Dim f As frmSurveyPrint = New frmSurveyPrint
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
+            f.Dispose()
             f = New frmNewLookSurveyPrint
         End If
 
 
         f.ShowDialog(Me)
+        f.Dispose()
 
     End Sub
 

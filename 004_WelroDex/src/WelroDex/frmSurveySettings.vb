@@ -90,10 +90,6 @@ Partial Public Class frmSurveySettings
         Return Global.CompilerShims.RosterHelpers.ParseDouble(text)
     End Function
 
-    Friend Shared Function GetEndDate(ByVal target As Object) As Date
-        Return DirectCast(target, Surveys.Survey).EndDate
-    End Function
-
     Friend Shared Function GetSendEmailCheckBox(ByVal target As Object) As Object
         Return DirectCast(target, frmSurveySettings).SendEmailCheck
     End Function
