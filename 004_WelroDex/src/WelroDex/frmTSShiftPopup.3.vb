@@ -72,7 +72,7 @@ Partial Public Class frmTSShiftPopup
             ' Runs only when the current group uses a travel log, and narrows visibility further
             ' to staff whose own record uses a log book. It depends on InputStaffCode and
             ' _staffList being assigned above.
-            _isClockVisible = WLST.UseLogBook
+            _isClockVisible = WLST IsNot Nothing AndAlso WLST.UseLogBook
         End If
     End Sub
 
