@@ -81,8 +81,10 @@ Public Class frmTimesheetColumnOrder
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
-        ' Clear the existing order
-        Me.Mappings.TimesheetColumnOrder.Clear()
+        ' Clear the existing order for this batch
+        For tsIndex = Me.Mappings.TimesheetColumnOrder.Count - 1 To 0 Step -1
+            If Me.Mappings.TimesheetColumnOrder(tsIndex).Batch = Me.BatchName Then Me.Mappings.TimesheetColumnOrder.RemoveAt(tsIndex)
+        Next
         Me.Mappings.TimesheetColumnCount = Convert.ToInt32(Me.NumericUpDown1.Value)
         For index = 0 To Me.grdTSOrder.usrRows.Count - 1
             ' Grid column 0 holds the name and column 1 the order number, as added in
