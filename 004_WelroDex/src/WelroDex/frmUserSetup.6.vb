@@ -55,6 +55,7 @@ Partial Public Class frmUserSetup
         If frm.ShowDialog(Me) = DialogResult.OK Then
             txtTextAtBottom.Text = frm.retText
         End If
+        frm.Dispose()
     End Sub
 
     ''' <summary>
@@ -65,6 +66,7 @@ Partial Public Class frmUserSetup
         If frm.ShowDialog(Me) = DialogResult.OK Then
             txtRosterByEmployeeFooter.Text = frm.retText
         End If
+        frm.Dispose()
     End Sub
 
 #End Region
