@@ -170,13 +170,17 @@ Partial Public Class frmViewTimesheet
         tplDetail.Sections.Insert(0, BuildTimesheetSection(lotWeekly, allFoundRates, allFoundChargeRates))
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            Call New DataLibrary.PrintOptionsForm("Roster and Timesheets for Dates", "Browse Roster and Timesheets", lsRate, tplDetail, _
+            Using frmPrint As New DataLibrary.PrintOptionsForm("Roster and Timesheets for Dates", "Browse Roster and Timesheets", lsRate, tplDetail, _
                                                   CustomisedAward, True, False, "", Nothing, Nothing, False, "", False, False, False, _
-                                                  Nothing, "", False).ShowDialog(Me)
+                                                  Nothing, "", False)
+                frmPrint.ShowDialog(Me)
+            End Using
         Else
-            Call New DepartmentPrinting.PrintOptionsForm("Roster and Timesheets for Dates", "Browse Roster and Timesheets", lsRate, tplDetail, _
+            Using frmPrint As New DepartmentPrinting.PrintOptionsForm("Roster and Timesheets for Dates", "Browse Roster and Timesheets", lsRate, tplDetail, _
                                                          CustomisedAward, True, False, "", Nothing, Nothing, False, "", False, False, False, _
-                                                         Nothing, "", False).ShowDialog(Me)
+                                                         Nothing, "", False)
+                frmPrint.ShowDialog(Me)
+            End Using
         End If
     End Sub
 
