@@ -22,7 +22,7 @@ Public Class frmgraph
 
   Public Property DisablePaint() As Boolean
     Get
-      Return mblnRepaint
+      Return Not mblnRepaint
     End Get
     Set(ByVal Value As Boolean)
       ' Stores the inverse: setting DisablePaint to True clears the flag, which makes the paint
@@ -154,7 +154,7 @@ Public Class frmgraph
         Try
           For i = 0 To c1Chart1.ChartGroups(0).ChartData.SeriesList.Count - 1    ' should get the maximum number of series
             rNext = c1Chart1.ChartGroups(0).DataIndexToRect(i, index)
-            If rNext.X <> 0 Or r.Y <> 0 Then Exit For
+            If rNext.X <> 0 Or rNext.Y <> 0 Then Exit For
           Next
           r = rNext
         Catch ex As Exception
