@@ -110,7 +110,7 @@ Public Module hrModule
         Return clr
     End Function
     Public Function ListofColorsx(ByVal HowMany As Integer) As List(Of String)
-        Dim r As New Random
+        Dim r As Random = rand
         Dim cco As New List(Of String)
         Dim clr As String = ""
         ' Each loop runs through 16 values, so the list is capped at 4096 colours.
@@ -139,7 +139,7 @@ Public Module hrModule
     Function ListOfColors(ByVal HowMany As Integer) As List(Of String)
         Dim allcolors = New List(Of String)
         Dim R As New Random
-        For i As Integer = 0 To HowMany
+        For i As Integer = 0 To HowMany - 1
             Dim mColor As String = ""
             mColor = ColorTranslator.ToHtml(RandomRGBColor)
             While ISColorDark(mColor)
@@ -152,7 +152,7 @@ Public Module hrModule
     Function ListOfColorsOld(ByVal HowMany As Integer) As List(Of String)
         Dim allcolors = New List(Of String)
         Dim R As New Random
-        For i As Integer = 0 To HowMany
+        For i As Integer = 0 To HowMany - 1
             Dim mColor As String = ""
             mColor = String.Format(StringTable.StringTable.GetMessageText(517664), R.Next(16777216))
             While ISColorDark(mColor)
