@@ -44,8 +44,8 @@ Partial Public Class hrstatistics
         Dim rnd As Random = New Random
         Dim Staff As ObsaTo.Core.StaffList
 
-        ' Any other error ends the load silently; the form controls are re-enabled after this
-        ' block either way.
+        ' Any other error ends the load with a message (not a cancel from the progress dialog,
+        ' which aborts the thread); the form controls are re-enabled after this block either way.
         Try
 
             Dim BHO As clGarviDexSettings = _comodMain.Clone(Of clGarviDexSettings)(_comodFiles.GarviDex)
@@ -85,8 +85,8 @@ Partial Public Class hrstatistics
 
                         tStaff = StaffUtilsv2_0.modAPIStaffv2_0.ConvertToclStaffForPrinting(vFile.Site_Stafflist())
 
-                        ' An error here drops only the rest of this site's staff; later sites are
-                        ' still read.
+                        ' An error in one staff entry skips only that entry; later entries and
+                        ' sites are still read.
                         Try
                             Staff = vFile.AdjustForDummysites_FromCentralised(vFile.Site_Stafflist())
 
@@ -94,7 +94,7 @@ Partial Public Class hrstatistics
                             For Each vItem In tStaff
                                 itemIndex += 1
 
-                                If Debugger.IsAttached Then Debugger.Break()
+                                Try
 
                                 ' This counts every staff entry read, including those skipped as
                                 ' duplicates.
@@ -162,6 +162,9 @@ Partial Public Class hrstatistics
 
                                 End If
 
+                                Catch exItem As Exception
+                                End Try
+
                             Next
                         Catch ex As Exception
                         End Try
@@ -175,6 +178,7 @@ Partial Public Class hrstatistics
             masterGrid = Nothing
 
         Catch ex As Exception
+            If Not TypeOf ex Is Threading.ThreadAbortException Then MessageDialogs.MessageBoxCompat.ShowMessage(Nothing, ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
 
         'Enable form controls
