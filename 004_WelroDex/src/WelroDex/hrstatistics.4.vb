@@ -144,6 +144,7 @@ Partial Public Class hrstatistics
         End If
         scale = C1.Win.C1Chart.PrintScaleEnum.ScaleToFit
         ps = New PageSettings()
+        Try
         For i = 0 To Me.tcReports.TabPages.Count - 1
             Tb = tcReports.TabPages(i)
             ' Every printed tab must hold a control at index 0, or Controls(0) throws.
@@ -164,7 +165,9 @@ Partial Public Class hrstatistics
             End If
         Next
         MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Sorry, cannot print this graph, due to legacy issues", MsgBoxStyle.OkOnly, Nothing)
-        EnableChartPaint(True)
+        Finally
+            EnableChartPaint(True)
+        End Try
     End Sub
 
     Public Function GetRectForChart(ByVal Ps As PageSettings) As Rectangle
