@@ -7,7 +7,7 @@ Partial Public Class hrstatistics
     ''' locale.
     ''' </summary>
     Public Function FromToDatesstr() As String
-        Return "'" & dtpStartDate.Value.ToString("d") & "' AND '" & dtpEndDate.Value.ToString("d")
+        Return "'" & dtpStartDate.Value.ToString("d") & "' AND '" & dtpEndDate.Value.ToString("d") & "'"
     End Function
 
     Sub ShowEntryExit()
