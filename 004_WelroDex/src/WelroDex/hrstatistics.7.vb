@@ -62,12 +62,15 @@ Partial Public Class hrstatistics
         fbd = New FolderBrowserDialog
         path = ""
         If fbd.ShowDialog() <> DialogResult.OK Then
+            fbd.Dispose()
             Me.EnableChartPaint(True)
             Exit Sub
         End If
         'fbd.SelectedPath contains the user selected folder
         path = fbd.SelectedPath
+        fbd.Dispose()
 
+        Try
         For i As Integer = 0 To Me.tcReports.TabPages.Count - 1
             tp = Me.tcReports.TabPages(i)
             ' Only the first control on each tab is checked, so each tab must hold at least one
@@ -94,7 +97,9 @@ Partial Public Class hrstatistics
         Next
 
         MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(519972) & path, MsgBoxStyle.OkOnly, Nothing)
-        Me.EnableChartPaint(True)
+        Finally
+            Me.EnableChartPaint(True)
+        End Try
     End Sub
 
     Private Sub OnResizeBegin(sender As System.Object, e As System.EventArgs)
@@ -109,11 +114,18 @@ Partial Public Class hrstatistics
     Private Sub RebuildReportTabs(ByVal sender As Object, e As RowColEventArgs)
         ' Clearing first leaves exactly one tab. Adding the shared detail grid moves it off
         ' whichever tab held it before.
+        Dim oldPages As New System.Collections.Generic.List(Of TabPage)
+        For Each oldPage As TabPage In Me.tcReports.TabPages
+            oldPages.Add(oldPage)
+        Next
         Me.tcReports.TabPages.Clear()
         Me.tcReports.TabPages.Add(StringTable.StringTable.GetMessageText(518148))  'add a new tab every time we make a change of site selection
         Dim newTabPage As TabPage = Me.tcReports.TabPages(Me.tcReports.TabPages.Count - 1)
         newTabPage.Name = StringTable.StringTable.GetMessageText(518168)
         newTabPage.Controls.Add(_detailGrid)   'add grid
+        For Each oldPage As TabPage In oldPages
+            oldPage.Dispose()
+        Next
 
         _detailGrid.Dock = System.Windows.Forms.DockStyle.Fill
     End Sub
