@@ -215,7 +215,7 @@ LeaveFunction:
                             If acr.MaxMins > 0 Then
                                 If balance > acr.MaxMins Then
                                     'Adjust amount
-                                    accrualInfo.Minutes = CSng(balance - acr.MaxMins)
+                                    accrualInfo.Minutes = CSng(accrualInfo.Minutes - (balance - acr.MaxMins))
                                 End If
                             End If
                         End If
@@ -1454,7 +1454,7 @@ NextGroupRole:
                                         accAmount,
                                         StartDate.AddDays(DayIndex),
                                         strIsProfInDays,
-                                        False, StartDate.AddDays(6),
+                                        False, StartDate.AddDays(If(GarviDex.FortnightlyTimesheet, 13, 6)),
                                         isDaily,
                                         isWeekly))
                     End If
