@@ -439,6 +439,7 @@ Partial Public Module modAlert
         Dim iItemIndex As Integer
         Dim iRowIndex As Integer
         Dim iRowIndex_StaffList As Integer
+        Dim sInputStaffCode As String = StaffCode
 
         Dim dDate As Date
 
@@ -456,6 +457,7 @@ Partial Public Module modAlert
                 iMaxIndex = App.RosterHelpers.RosterEntries.Count - 1
                 For iItemIndex = 0 To iMaxIndex
 
+                    StaffCode = sInputStaffCode
                     'match the staff member in this store by their payroll code
                     If Not _comodFiles.GarviDex.CentralisedPayrollBureau OrElse Not _comodFiles.GarviDex.AllowAssigningStaffToMultipleStores Then
                         If PayCode <> "" Then
