@@ -16,11 +16,11 @@ Public Module modAlsatiaCustomMapping
         Dim Location1 As String
         Dim Classification1 As String
 
-        ' A Nothing string equals "" in Visual Basic, so Nothing is kept as it is and ToUpper is
+        ' A Nothing string equals "" in Visual Basic, so Nothing becomes "" and ToUpper is
         ' never called on it. EmployType gets no such check and is upper-cased directly, so
         ' callers must pass a non-Nothing value.
         If Classification = "" Then
-            ClassificationOrig = Classification
+            ClassificationOrig = ""
         Else
             ClassificationOrig = Classification.ToUpper.Trim.Replace(StringTable.StringTable.GetMessageText(4832), "")
         End If
@@ -141,7 +141,7 @@ Public Module modAlsatiaCustomMapping
         Dim ClassificationOrig As String
 
         If Classification = "" Then
-            ClassificationOrig = Classification
+            ClassificationOrig = ""
         Else
             ' The value is trimmed before the text is removed, so spaces left at the ends by the
             ' removal stay and can stop exact matches.
