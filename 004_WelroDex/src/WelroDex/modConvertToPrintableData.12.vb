@@ -55,7 +55,10 @@ Partial Public Module modConvertToPrintableData
 
         ' The width of this sample text in the 12pt regular font is the wrap width for every row
         ' height below. The label exists only to supply a Graphics object.
-        SizeOfText = dummyLabel.CreateGraphics().MeasureString(StringTable.StringTable.GetMessageText(246386), New Font(StringTable.StringTable.GetMessageText(35834), 12, FontStyle.Regular))
+        Using g As Graphics = dummyLabel.CreateGraphics(), f As New Font(StringTable.StringTable.GetMessageText(35834), 12, FontStyle.Regular)
+            SizeOfText = g.MeasureString(StringTable.StringTable.GetMessageText(246386), f)
+        End Using
+        dummyLabel.Dispose()
 
         width = CInt(SizeOfText.Width)
 
