@@ -89,7 +89,7 @@ Partial Module modConvertToPrintableData
 				' With a weekly roster starting 20 days after the rotation start and WeekCount 4,
 				' this gives 20\7 = 2, 2 Mod 4 = 2, plus 1 = week 3. WeekCount must not be zero,
 				' because integer Mod by zero throws.
-				Dim RotatingWeekNumber As Integer = (DaysSpan.Days \ If(GarviDex.FortnightlyRoster, 14, 7)) Mod RotatingRosterInfo.WeekCount + 1
+				Dim RotatingWeekNumber As Integer = ((CInt(Math.Floor(DaysSpan.Days / If(GarviDex.FortnightlyRoster, 14, 7))) Mod RotatingRosterInfo.WeekCount) + RotatingRosterInfo.WeekCount) Mod RotatingRosterInfo.WeekCount + 1
 				RotatingWeekText = "     Roster Week: " & If(GarviDex.FortnightlyRoster, "Fortnight ", "Week ") & "" & RotatingWeekNumber.ToString & ""
 			End If
 			RotatingRosterInfo = Nothing
@@ -151,6 +151,7 @@ Partial Module modConvertToPrintableData
 		UnderHeadingRow.Cells.AddText("Staff", enumTextAlignment.MiddleLeft, , clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM)
 
 		Dim PubHolCols(6) As Boolean
+		Dim PubHolCol As Integer = 0
 
 		For i As Integer = 0 To 6
 			If GlobalPrintShowAllDepts Then
@@ -167,8 +168,9 @@ Partial Module modConvertToPrintableData
 				DayHeaderRow.Cells.AddText(Format(StartDate.AddDays(i), "dddd d MMM yyyy"), , , clPrintData.enumBorders.ALL, True)
 				' Public holidays are only looked up for dated headings, so weekday-only headings
 				' are never coloured.
-				PubHolCols(i) = PubHols.IsPubHol(StartDate.AddDays(i))
+				PubHolCols(PubHolCol) = PubHols.IsPubHol(StartDate.AddDays(i))
 			End If
+			PubHolCol += 1
 
 			UnderHeadingRow.Cells.AddText("", , , clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM)
 
@@ -178,7 +180,8 @@ Partial Module modConvertToPrintableData
 		'Colour the public holiday columns.
 		For i As Integer = 1 To DayHeaderRow.Cells.Count - 1 Step 2
 			' Cell 0 sits under the staff column and each day adds a spacer cell then a name cell,
-			' so cells i and i+1 belong to day (i-1)/2. For example, cells 5 and 6 are day 2.
+			' so cells i and i+1 belong to printed day column (i-1)/2. For example, cells 5 and 6 are
+			' printed day column 2.
 			If PubHolCols(CInt((i - 1) / 2)) Then
 				DayHeaderRow.Cells.Item(i).Body.SetColours(Color.Maroon, Color.White)
 				DayHeaderRow.Cells.Item(i + 1).Body.SetColours(Color.Maroon, Color.White)
