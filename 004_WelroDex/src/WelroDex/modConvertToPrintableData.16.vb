@@ -171,10 +171,10 @@ Partial Public Module modConvertToPrintableData
 
         'Print once if we have a full day splitter
         If stretchWholeDayRoleType <> "" Then
-            ' Colours come from splits(0).RoleType, which is not always the single role collected
-            ' above. The pre cell is blanked and all three post sections stretch over it, so the
-            ' role name prints once across both columns.
-            modConvertToPrintableData.SetColoursForDepartmentAndRole(splits(0).RoleType, defaultFore, defaultBack, pg, pt)
+            ' Colours come from the single role collected above. The pre cell is blanked and all
+            ' three post sections stretch over it, so the role name prints once across both
+            ' columns.
+            modConvertToPrintableData.SetColoursForDepartmentAndRole(stretchWholeDayRoleType, defaultFore, defaultBack, pg, pt)
             cdPreBreak.Body.Text = ""
             cdPreBreak.Header.Text = ""
             cdPreBreak.Footer.Text = ""
