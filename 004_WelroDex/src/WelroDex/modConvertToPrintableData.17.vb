@@ -212,7 +212,7 @@ SplitUntilRequired:
                     D2.Header.SetColours(ColB, ColA)
                     SetText(D2.Header, s2(Col) & My.Resources.MiscStrings.MISC_COL_SPAN_STAFF_AT & ByVal2(Col))
                     D2.StretchHeaderToPreviousColumn = True
-                ElseIf EDay.RosterSplits.Item(1).RoleType <> "" Then
+                Else
                     ApplyColours(D2.Footer, ColB, ColA)
                     SetText(D2.Footer, s2(Col) & My.Resources.MiscStrings.MISC_COL_SPAN_STAFF_AT & ByVal2(Col))
                     D2.StretchFooterToPreviousColumn = True
