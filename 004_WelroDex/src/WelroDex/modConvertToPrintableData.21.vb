@@ -61,9 +61,12 @@ Partial Public Module modConvertToPrintableData
                                     End If
                                 End If
 
-                                ' Split 0 has no predecessor, so it is never merged or
-                                ' department-filtered here.
-                                If l = 0 Then Exit For
+                                ' Split 0 has no predecessor, so it is never merged; it is
+                                ' only department-filtered here.
+                                If l = 0 Then
+                                    If deptList.Count > 0 AndAlso Not deptList.Contains(.RosterSplits(l).Department) Then .RosterSplits.RemoveAt(l)
+                                    Exit For
+                                End If
 
                                 Dim tmpDidCombine As Boolean = False
 
@@ -401,29 +404,30 @@ Partial Public Module modConvertToPrintableData
                     ' the measured height of its longest text, in Arial 9 wrapped to the computed
                     ' width. This overrides the 30 given when each row was built.
                     For r = 0 To sec.Rows.Count - 1
-                        Dim label As New Label
+                        Using label As New Label, g As Graphics = label.CreateGraphics(), measureFont As New Font("Arial", 9, FontStyle.Regular)
 
-                        Dim longestCellText As String = ""
-                        Dim width As Integer = label.CreateGraphics().MeasureString(tFooter, New Font("Arial", 9, FontStyle.Regular)).Width()
-                        ' this is just a rough calculation based on trial and error with debug print
-                        Dim pageMargins As Single = (leftMargin + rightMargin) - 1
-                        Dim cellWidth As Single = pageMargins / sec.Rows(r).Cells.Count
-                        width = width - ((cellWidth) * 38)
-                        ' Cell 0 (the day or label column) is not measured. longestCellText only
-                        ' grows, so the last assignment in this loop is the height for the longest
-                        ' text.
-                        For c = 1 To sec.Rows(r).Cells.Count - 1
-                            Dim thisCellText As String = sec.Rows(r).Cells(c).Body.Text
+                            Dim longestCellText As String = ""
+                            Dim width As Integer = g.MeasureString(tFooter, measureFont).Width()
+                            ' this is just a rough calculation based on trial and error with debug print
+                            Dim pageMargins As Single = (leftMargin + rightMargin) - 1
+                            Dim cellWidth As Single = pageMargins / sec.Rows(r).Cells.Count
+                            width = width - ((cellWidth) * 38)
+                            ' Cell 0 (the day or label column) is not measured. longestCellText only
+                            ' grows, so the last assignment in this loop is the height for the longest
+                            ' text.
+                            For c = 1 To sec.Rows(r).Cells.Count - 1
+                                Dim thisCellText As String = sec.Rows(r).Cells(c).Body.Text
 
-                            If (thisCellText.Length > longestCellText.Length) Then
-                                longestCellText = thisCellText
+                                If (thisCellText.Length > longestCellText.Length) Then
+                                    longestCellText = thisCellText
 
-                            End If
+                                End If
 
-                            Dim thisHeight As Integer = label.CreateGraphics().MeasureString(longestCellText, New Font("Arial", 9, FontStyle.Regular), width).Height()
-                            sec.Rows(r).Height = thisHeight
+                                Dim thisHeight As Integer = g.MeasureString(longestCellText, measureFont, width).Height()
+                                sec.Rows(r).Height = thisHeight
 
-                        Next
+                            Next
+                        End Using
                     Next
 
                     ' When enabled, the configured footer text prints at the bottom of each
