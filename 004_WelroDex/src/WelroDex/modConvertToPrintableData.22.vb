@@ -81,12 +81,8 @@ Partial Public Module modConvertToPrintableData
          ' Break text needs a following split, so the last or only split of a day gets no hour
          ' text.
          If lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits.Count > lSplitIndex + 1 Then
-            If lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(lSplitIndex).Span.EndTime = lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(lSplitIndex + 1).Span.StartTime Then
-               lHour = StringTable.StringTable.GetMessageText(247234) & lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(1).Span.EndTime.ToString(True, False) & StringTable.StringTable.GetMessageText(25248) & lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(2).Span.StartTime.ToString(True, False)
-            Else
-               ' The break runs from this split's end to the next split's start.
-               lHour = StringTable.StringTable.GetMessageText(247234) & lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(lSplitIndex).Span.EndTime.ToString(True, False) & StringTable.StringTable.GetMessageText(25248) & lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(lSplitIndex + 1).Span.StartTime.ToString(True, False)
-            End If
+            ' The break runs from this split's end to the next split's start.
+            lHour = StringTable.StringTable.GetMessageText(247234) & lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(lSplitIndex).Span.EndTime.ToString(True, False) & StringTable.StringTable.GetMessageText(25248) & lHoursRosterWithDepts.Rows(lRowIndex).Days(lColIndex).RosterSplits(lSplitIndex + 1).Span.StartTime.ToString(True, False)
          End If
       End If
 
