@@ -253,9 +253,9 @@ Partial Public Module modConvertToPrintableData
                                 ' When the first two splits meet end to start, the break shown is
                                 ' the one between splits 1 and 2. Otherwise it is the one between
                                 ' splits 0 and 1.
-                                If Day.RosterSplits(0).Span.EndTime = Day.RosterSplits(1).Span.StartTime AndAlso Day.RosterSplits.Count > 2 Then
+                                If Day.RosterSplits.Count > 2 AndAlso Day.RosterSplits(0).Span.EndTime = Day.RosterSplits(1).Span.StartTime Then
                                     Contents &= " break " & Day.RosterSplits(1).Span.EndTime.ToString(True, True) & "  " & Day.RosterSplits(2).Span.StartTime.ToString(True, True)
-                                Else
+                                ElseIf Day.RosterSplits.Count > 1 Then
                                     Contents &= " break " & Day.RosterSplits(0).Span.EndTime.ToString(True, True) & "  " & Day.RosterSplits(1).Span.StartTime.ToString(True, True)
                                 End If
                         End Select
@@ -268,9 +268,9 @@ Partial Public Module modConvertToPrintableData
 
                 ' Totals are summed in minutes. Splits whose role is flagged NoRosterPrint in the
                 ' pay group are left out.
-                If LocOpts.Roster.PrintTotalHours = True Then
+                If LocOpts.Roster.PrintTotalHours = True AndAlso row.Days(DayIndex).RosterSplits IsNot Nothing Then
 
-                    Dim r As Integer
+                    Dim r As Integer = -1
                     For i As Integer = 0 To row.Days(DayIndex).RosterSplits.Count - 1
 
                         If Not CurrentEmployee = -1 Then r = PayGroups.IndexOfRole((row.Days(DayIndex).RosterSplits(i).RoleType), Staff(CurrentEmployee).PayGroup)
@@ -300,8 +300,10 @@ Partial Public Module modConvertToPrintableData
 
         Dim CuratorMode2 As Boolean = False
         Dim Dummyrow2 As New Label
+        Dim Graphics2 As Graphics = Dummyrow2.CreateGraphics
+        Dim Font2 As New Font("Arial", 9, FontStyle.Regular)
         Dim LongestCellText2 As String = ""
-        Dim ReqHeight2 As Integer = CInt(Dummyrow2.CreateGraphics.MeasureString("prevent too", New Font("Arial", 9, FontStyle.Regular)).Width)
+        Dim ReqHeight2 As Integer = CInt(Graphics2.MeasureString("prevent too", Font2).Width)
         Dim leftMargin2 As Single = LocOpts.Printing.LeftMargin
         Dim rightMargin2 As Single = LocOpts.Printing.RightMargin
         Dim colWidth2 As Single = (leftMargin2 + rightMargin2 - 1) / DepartmentRow.Cells.Count
@@ -318,7 +320,7 @@ Partial Public Module modConvertToPrintableData
             End If
 
             If DepartmentRow.Cells(i).Body.Text.Length > LongestCellText2.Length Then LongestCellText2 = DepartmentRow.Cells(i).Body.Text
-            Dim RequiredHeight2 As Integer = CInt(Dummyrow2.CreateGraphics.MeasureString(LongestCellText2, New Font("Arial", 9, FontStyle.Regular), ReqHeight2).Height)
+            Dim RequiredHeight2 As Integer = CInt(Graphics2.MeasureString(LongestCellText2, Font2, ReqHeight2).Height)
 
             ' Ultra-compact rows take the measured height. Otherwise the height never drops below
             ' 30 unless the name cell is empty.
@@ -337,6 +339,10 @@ Partial Public Module modConvertToPrintableData
                 End If
             End If
         Next
+
+        Font2.Dispose()
+        Graphics2.Dispose()
+        Dummyrow2.Dispose()
 
         If CuratorMode2 Then Sect.Rows.Add(DepartmentRow)
 
