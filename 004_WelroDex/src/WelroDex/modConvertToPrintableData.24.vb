@@ -248,7 +248,7 @@ Partial Public Module modConvertToPrintableData
                                     Case enmBreakPrinting.PRINT_BREAK_TIMES
                                         Dim BreakStartAndEndPrinted As Boolean = False
                                         For CurrentSplit As Integer = 0 To .RosterSplits.Count - 1
-                                            If CurrentSplit + 1 < .RosterSplits.Count - 1 AndAlso .RosterSplits(CurrentSplit + 1).Span.StartTime - .RosterSplits(CurrentSplit).Span.EndTime > 0 Then
+                                            If CurrentSplit + 1 < .RosterSplits.Count AndAlso .RosterSplits(CurrentSplit + 1).Span.StartTime - .RosterSplits(CurrentSplit).Span.EndTime > 0 Then
                                                 CellText = CellText & StringTable.StringTable.GetMessageText(247680) & .RosterSplits(CurrentSplit).Span.EndTime.ToString(True, True) & StringTable.StringTable.GetMessageText(25248) & .RosterSplits(CurrentSplit + 1).Span.StartTime.ToString(True, True)
                                                 BreakStartAndEndPrinted = True
                                                 Exit For
@@ -257,7 +257,7 @@ Partial Public Module modConvertToPrintableData
                                         ' If no gap was printed, falls back to the boundary
                                         ' between splits 0 and 1. When those two touch, it uses
                                         ' the boundary between splits 1 and 2 instead.
-                                        If BreakStartAndEndPrinted = False Then
+                                        If BreakStartAndEndPrinted = False AndAlso .RosterSplits.Count > 1 Then
                                             If .RosterSplits(0).Span.EndTime = .RosterSplits(1).Span.StartTime AndAlso .RosterSplits.Count > 2 Then
                                                 CellText = CellText & StringTable.StringTable.GetMessageText(247680) & .RosterSplits(1).Span.EndTime.ToString(True, True) & StringTable.StringTable.GetMessageText(25248) & .RosterSplits(2).Span.StartTime.ToString(True, True)
                                             Else
@@ -359,10 +359,12 @@ Partial Public Module modConvertToPrintableData
             Dim foundData As Boolean = False
             Dim longestText As String = ""
             Dim lbl As New Label
+            Dim lblGraphics As Graphics = lbl.CreateGraphics
+            Dim measureFont As New Font(StringTable.StringTable.GetMessageText(35834), 9, FontStyle.Regular)
             ' Available width is the width of reference text 247692 in the 9 pt font, less 38
             ' times the average margin share per cell. For example, margins of 20 and 20 with 10
             ' cells give (20 + 20 - 1) / 10 = 3.9, and 3.9 × 38 = 148.2 is taken off.
-            Dim availWidth As Integer = CInt(lbl.CreateGraphics.MeasureString(StringTable.StringTable.GetMessageText(247692), New Font(StringTable.StringTable.GetMessageText(35834), 9, FontStyle.Regular)).Width)
+            Dim availWidth As Integer = CInt(lblGraphics.MeasureString(StringTable.StringTable.GetMessageText(247692), measureFont).Width)
             Dim leftMargin As Single = LocOpts.Printing.LeftMargin
             Dim rightMargin As Single = LocOpts.Printing.RightMargin
             Dim avgEachWidth As Single = (leftMargin + rightMargin - 1) / cols(RowNum).Cells.Count
@@ -378,7 +380,7 @@ Partial Public Module modConvertToPrintableData
                 End If
                 ' Height is measured from the longest text seen so far, wrapped at availWidth.
                 ' After the loop it reflects the line's longest cell.
-                Dim newRowHeight As Integer = CInt(lbl.CreateGraphics.MeasureString(longestText, New Font(StringTable.StringTable.GetMessageText(35834), 9, FontStyle.Regular), availWidth).Height)
+                Dim newRowHeight As Integer = CInt(lblGraphics.MeasureString(longestText, measureFont, availWidth).Height)
 
                 If LocOpts.Roster.UltraCompactRowsInCompactRoster Then
                     cols(RowNum).Height = newRowHeight
@@ -396,6 +398,9 @@ Partial Public Module modConvertToPrintableData
                     End If
                 End If
             Next
+            measureFont.Dispose()
+            lblGraphics.Dispose()
+            lbl.Dispose()
             ' A line with no day cells never enters the loop, so foundData stays False and the
             ' line is not added.
             If foundData Then
