@@ -169,21 +169,23 @@ Namespace WelroDex
 
             For j = 0 To TSSectionDetail.Rows.Count - 1
                 ' When decimal hours and dollars are both printed, the last heading column is left
-                ' out of the summing. Each row must have at least as many cells as the loop bound
-                ' reaches.
-                For p = 0 To If(isPrintHrsToDec AndAlso _comodFiles.GlobalSettings.DollarsOnTSSummary, ColPositionHoursEnd - 1, ColPositionHoursEnd)
+                ' out of the summing. A row with fewer cells is summed only as far as its last
+                ' cell.
+                For p = 0 To Math.Min(If(isPrintHrsToDec AndAlso _comodFiles.GlobalSettings.DollarsOnTSSummary, ColPositionHoursEnd - 1, ColPositionHoursEnd), CellDetailCount(TSSectionDetail.Rows(j).Cells) - 1)
                     If CompareStrings(TSSectionDetail.Rows(j).Cells(p).Body.Text, LookupString(25248), False) = 0 Then
                         TSSectionDetail.Rows(j).Cells(p).Body.Text = CStr(LookupString(25248))
                     Else
-                        ' Non-numeric cells add -9999 to that column's total, so a column holding
-                        ' any text cell carries that offset in its grand total.
+                        ' Non-numeric cells read as -9999 and are left out of that column's
+                        ' total.
                         CellValue = CSng(IifValue(IsNumeric(TSSectionDetail.Rows(j).Cells(p).Body.Text), ValToDouble(GetText(TSSectionDetail.Rows(j).Cells(p).Body)), -9999))
                         ' The first column holding a non-negative number marks where the hour
                         ' columns start, and the grand-total label goes one cell to its left.
                         If CellValue >= 0 And ColPositionHoursStart = -1 Then
                             ColPositionHoursStart = p
                         End If
-                        ColHrsTotal(p) += CellValue
+                        If IsNumeric(TSSectionDetail.Rows(j).Cells(p).Body.Text) Then
+                            ColHrsTotal(p) += CellValue
+                        End If
                     End If
                 Next p
             Next j
