@@ -76,7 +76,7 @@ Partial Public Module modConvertToPrintableData
                 HeadingRow.Cells.AddText(DollarsHeading, enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
             End If
         End If
-        If Not ShowJobSummary AndAlso IncludeTotalsRow AndAlso AddExportPreTaxHoursTotal Then
+        If Not _comodFiles.GlobalSettings.DollarsOnTSSummary AndAlso Not ShowJobSummary AndAlso IncludeTotalsRow AndAlso AddExportPreTaxHoursTotal Then
             HeadingRow.Cells.AddText(DollarsHeading, enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
         End If
 
