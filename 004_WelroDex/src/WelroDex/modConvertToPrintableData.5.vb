@@ -31,6 +31,7 @@ Partial Public Module modConvertToPrintableData
         Dim roleType As String
         Dim roleIndex As Integer
         Dim roleNames As List(Of String)
+        Dim mainRowIndex As Integer
 
         headingRow.Cells.AddText(StringResources2.StringTable.GetMessageText(245464))
         headingRow.Cells.AddText(StringResources2.StringTable.GetMessageText(25432))
@@ -67,6 +68,7 @@ Partial Public Module modConvertToPrintableData
                     sectionGroup = payGroup.Groups(groupIndex)
                 End If
 
+                mainRowIndex = section.Rows.Count
                 section.Rows.Add(GetTimesheetRowDetail(payGroup, staff, PrintDate, submittedData, rowIndex, runningHours, HideStaffOnLeave, sectionGroup, showLeaveBalances, HideStaffNotOnTimesheets, ShowRosterPatternID, ShowLastModified, FlagLeave))
 
                 ' count the columns that are not leave
@@ -116,9 +118,9 @@ Partial Public Module modConvertToPrintableData
                                     ' staff member's own row. It fills the three cells after the
                                     ' two fixed cells and the columnCount column cells. Later ones
                                     ' go into rows of their own.
-                                    section.Rows(rowIndex).Cells(2 + columnCount).Body.Text = submittedData.Rows(rowIndex).Days(dayIndex).PaidSplits(splitIndex).RoleType
-                                    section.Rows(rowIndex).Cells(2 + columnCount + 1).Body.Text = printableHours
-                                    section.Rows(rowIndex).Cells(2 + columnCount + 2).Body.Text = CStr(submittedData.TimeSheetStartDate.AddDays(dayIndex))
+                                    section.Rows(mainRowIndex).Cells(2 + columnCount).Body.Text = submittedData.Rows(rowIndex).Days(dayIndex).PaidSplits(splitIndex).RoleType
+                                    section.Rows(mainRowIndex).Cells(2 + columnCount + 1).Body.Text = printableHours
+                                    section.Rows(mainRowIndex).Cells(2 + columnCount + 2).Body.Text = CStr(submittedData.TimeSheetStartDate.AddDays(dayIndex))
                                     isPrinted = True
                                 End If
                             End If
@@ -142,9 +144,9 @@ Partial Public Module modConvertToPrintableData
                         End If
 
                         If Not isPrinted Then
-                            section.Rows(rowIndex).Cells(2 + columnCount).Body.Text = StringResources2.StringTable.GetMessageText(145264)
-                            section.Rows(rowIndex).Cells(2 + columnCount + 1).Body.Text = printableHours
-                            section.Rows(rowIndex).Cells(2 + columnCount + 2).Body.Text = CStr(submittedData.TimeSheetStartDate.AddDays(dayIndex))
+                            section.Rows(mainRowIndex).Cells(2 + columnCount).Body.Text = StringResources2.StringTable.GetMessageText(145264)
+                            section.Rows(mainRowIndex).Cells(2 + columnCount + 1).Body.Text = printableHours
+                            section.Rows(mainRowIndex).Cells(2 + columnCount + 2).Body.Text = CStr(submittedData.TimeSheetStartDate.AddDays(dayIndex))
                             isPrinted = True
                         Else
                             Dim phRow As clPrintData.RowDetail = BuildPublicHolidayRow(payGroup, submittedData, rowIndex, sectionGroup, dayIndex, columnCount, roleNames)
