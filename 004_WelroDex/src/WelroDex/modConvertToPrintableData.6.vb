@@ -192,13 +192,13 @@ Partial Public Module modConvertToPrintableData
                 ws2 = CStr(ConcatArray(New String() {CStr(LookupString(32352)), CStr(FormatValue(TotalWage, LookupString(17134))), StringTable.StringTable.GetMessageText(44902), ws2, CStr(LookupString(245952))}))
             End If
             If BaseAndTimes Then
-                SetText(x.Cells(3).Body, ws2)
+                SetText(x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 4, 3)).Body, ws2)
             Else
                 x.Cells.AddText(ws2)
             End If
         Else
             If BaseAndTimes Then
-                x.Cells(3).Body.Text = CStr(LookupString(25248))
+                x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 4, 3)).Body.Text = CStr(LookupString(25248))
             Else
                 x.Cells.AddText(StringTable.StringTable.GetMessageText(25248))
             End If
@@ -206,9 +206,9 @@ Partial Public Module modConvertToPrintableData
 
         If BaseAndTimes Then
             If TotalHoursPaid <> 0 Then
-                SetText(x.Cells(2).Body, Format(TotalHoursPaid, CStr(LookupString(134282))))
+                SetText(x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 3, 2)).Body, Format(TotalHoursPaid, CStr(LookupString(134282))))
             Else
-                SetText(x.Cells(2).Body, StringTable.StringTable.GetMessageText(25248))
+                SetText(x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 3, 2)).Body, StringTable.StringTable.GetMessageText(25248))
             End If
         Else
             If TotalHoursPaid <> 0 Then
@@ -222,10 +222,10 @@ Partial Public Module modConvertToPrintableData
             ' Users without financial access see a fixed text instead of the wage. Their hidden
             ' wage is also left out of GrandTotalWage, so the grand total only sums wages that are
             ' shown.
-            If IsEntryIncluded(Staff(StaffIdNum)) And Not IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+            If StaffIdNum <> -1 AndAlso (IsEntryIncluded(Staff(StaffIdNum)) And Not IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
                 x.Cells.AddText(CStr(LookupString(245566)))
                 GrandTotalWage = GrandTotalWage + 0
-            ElseIf IsEntryIncluded(Staff(StaffIdNum)) And IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+            ElseIf StaffIdNum <> -1 AndAlso (IsEntryIncluded(Staff(StaffIdNum)) And IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
                 x.Cells.AddText(CStr(ConcatTwo(StringTable.StringTable.GetMessageText(32352), FormatValue(TotalWage, LookupString(17134)))))
                 GrandTotalWage = GrandTotalWage + TotalWage
             Else
