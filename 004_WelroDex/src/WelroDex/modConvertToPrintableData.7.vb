@@ -387,13 +387,13 @@ Partial Public Module modConvertToPrintableData
         End If
 
         If ShowGrossWages AndAlso DimSundaysTimesheets Then
-            ' This uses And, so both calls always run. Included entries seen by users without
-            ' SEE_ADMIN_FINANCIALS get a fixed text, and their wage adds nothing to
-            ' TotalWorkedHoursForRow.
-            If IsEntryIncluded(Staff(MinStaffIndex)) And Not IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+            ' This uses And, so both calls run whenever the staff entry was found. Included entries
+            ' seen by users without SEE_ADMIN_FINANCIALS get a fixed text, and their wage adds
+            ' nothing to TotalWorkedHoursForRow.
+            If MinStaffIndex <> -1 AndAlso (IsEntryIncluded(Staff(MinStaffIndex)) And Not IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
                 Printrow.Cells.AddText(CStr(LookupString(245566)))
                 TotalWorkedHoursForRow = TotalWorkedHoursForRow + 0
-            ElseIf RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(Staff(MinStaffIndex)) And IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+            ElseIf MinStaffIndex <> -1 AndAlso (RosterRules2.StaffRosterHelpers.IsHiddenFromNonAdmins(Staff(MinStaffIndex)) And IsActionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS)) Then
                 Printrow.Cells.AddText(CStr(ConcatTwo(StringTable.StringTable.GetMessageText(32352), FormatValue(TotalWage, StringTable.StringTable.GetMessageText(17134)))))
                 TotalWorkedHoursForRow = TotalWorkedHoursForRow + TotalWage
             Else
