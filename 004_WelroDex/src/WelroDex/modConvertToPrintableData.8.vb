@@ -118,12 +118,12 @@ Partial Public Module modConvertToPrintableData
         End If
 
         If ForcePayGroup = True Then
-            outSection.ApplyColumnStyle(3, enumTextAlignment.MiddleLeft, 10, FontStyle.Bold)
+            outSection.ApplyColumnStyle(ColTarg, enumTextAlignment.MiddleLeft, 10, FontStyle.Bold)
             ColTarg += 1
         End If
 
         If _comodFiles.GlobalSettings.MinimumHoursOnTSSummary = True Then
-            outSection.ApplyColumnStyle(4, enumTextAlignment.MiddleRight, 10, FontStyle.Bold)
+            outSection.ApplyColumnStyle(ColTarg, enumTextAlignment.MiddleRight, 10, FontStyle.Bold)
             ColTarg += 1
         End If
 
