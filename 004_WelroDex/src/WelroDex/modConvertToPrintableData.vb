@@ -14,7 +14,6 @@ Partial Public Module modConvertToPrintableData
     Private Const RES_X_Timesheet As String = " - "
     Private Const RES_DateTotalStaffNote As String = "Date"
     Private Const RES_Notes As String = "Notes"
-    Private Const RES_Employee As String = "Employee"
     Private Const RES_Surname As String = "Surname"
     Private Const RES_FirstName As String = "First Name"
     ''' <summary>Put before the code of a staff member not in the staff list.</summary>
@@ -237,7 +236,7 @@ Partial Public Module modConvertToPrintableData
                     deptNote = DeptNotes(i)(x).Notes.Trim
                     If deptNote = "" Then Continue For
                     rowDetail = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-                    rowDetail.Cells.AddText(Format(StartDate.AddDays(i), "date dd MMM"), -1, -1, -1, False, Nothing)
+                    rowDetail.Cells.AddText(Format(StartDate.AddDays(i), "ddd dd MMM"), -1, -1, -1, False, Nothing)
                     rowDetail.Cells.AddText(DeptNotes(i)(x).Department & ": " & deptNote, -1, -1, -1, False, Nothing)
                     stbl.Rows.Add(rowDetail)
                     ' The height is set after the row is added. It is measured from the note text
@@ -247,7 +246,7 @@ Partial Public Module modConvertToPrintableData
             Else
                 If DayNotes(i) Is Nothing OrElse DayNotes(i).Trim = "" Then Continue For
                 rowDetail = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-                rowDetail.Cells.AddText(Format(StartDate.AddDays(i), "date dd MMM"), -1, -1, -1, False, Nothing)
+                rowDetail.Cells.AddText(Format(StartDate.AddDays(i), "ddd dd MMM"), -1, -1, -1, False, Nothing)
                 rowDetail.Cells.AddText(DayNotes(i).Trim, -1, -1, -1, False, Nothing)
                 stbl.Rows.Add(rowDetail)
                 rowDetail.Height = measureStringHeight(DayNotes(i).Trim, -1, Nothing) + 5
@@ -281,9 +280,9 @@ Partial Public Module modConvertToPrintableData
         If submitTerms Is Nothing Then Return stblTerms
 
         rowHeading = New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 14, System.Drawing.FontStyle.Bold, False)
-        rowHeading.Cells.AddText(RES_Employee, -1, -1, -1, False, Nothing)
         rowHeading.Cells.AddText(RES_Surname, -1, -1, -1, False, Nothing)
         rowHeading.Cells.AddText(RES_FirstName, -1, -1, -1, False, Nothing)
+        rowHeading.Cells.AddText("Date", -1, -1, -1, False, Nothing)
 
         stblTerms.HeadingRows.Add(rowHeading)
         For i = 0 To submitTerms.Count - 1
