@@ -90,7 +90,9 @@ Public Module modPrint
 				' 10 or the size is no longer above 8. From 20 px the passes try 20, 19.8, 19.6
 				' and so on.
 				Do
-					Font = New Font(Font.Name, Size, Font.Style, GraphicsUnit.Pixel)
+					Dim OldFont As Font = Font
+					Font = New Font(OldFont.Name, Size, OldFont.Style, GraphicsUnit.Pixel)
+					OldFont.Dispose()
 
 					NewArea = Graphics.MeasureString(Text, Font, Area)
 					Size *= 0.99F
@@ -99,7 +101,9 @@ Public Module modPrint
 				' Size is one step below the last font built. Falling under 8 sets the font to
 				' exactly 8 px, so the text never goes smaller even when it still overflows.
 				If Size < 8 Then
-					Font = New Font(Font.Name, 8, Font.Style, GraphicsUnit.Pixel)
+					Dim OldFont As Font = Font
+					Font = New Font(OldFont.Name, 8, OldFont.Style, GraphicsUnit.Pixel)
+					OldFont.Dispose()
 				End If
 			End If
 
@@ -198,6 +202,7 @@ Public Module modPrint
 		Private Sub DrawBackground(ByVal Graphics As Graphics, Optional ByVal isBody As Boolean = False)
 			Dim Brush As New SolidBrush(BackColour)
 			Graphics.FillRectangle(Brush, X, Y, Width, Height)
+			Brush.Dispose()
 
 			' Left
 			For i As Integer = 0 To (LeftBorderWidth - 1)
@@ -253,7 +258,10 @@ Public Module modPrint
 					Format.LineAlignment = StringAlignment.Near
 			End Select
 
-			Graphics.DrawString(Text, Font, New SolidBrush(ForeColour), Loc, Format)
+			Using TextBrush As New SolidBrush(ForeColour)
+				Graphics.DrawString(Text, Font, TextBrush, Loc, Format)
+			End Using
+			Format.Dispose()
 		End Sub
 
 	End Class
