@@ -102,6 +102,9 @@ Public Module modRolesDepts
             Else
                 AppendRole = Not ForBookingOnly OrElse thisrole.AllowBook
             End If
+            If Not stfUse(stfIndex).rawNotEnt Is Nothing AndAlso stfUse(stfIndex).rawNotEnt.Contains(payUse.Roles(i).Name) Then
+                AppendRole = False
+            End If
 
             If AppendRole AndAlso Not lst.Contains(thisrole.Name) AndAlso thisrole.ApplicGroups.Contains(payUse.Groups(GroupIndex).Name) Then
                 ' apply check whether alt rate value has been specified and use it to eval bool
