@@ -95,8 +95,6 @@ Partial Public Module modSportal
                 sInfo = sInfo & " | "
             End Try
 
-            sInfo = EscapeSqlText(u, sInfo)
-
             Dim sVersion As String
 
             Try
@@ -108,8 +106,6 @@ Partial Public Module modSportal
             Catch ex As Exception
                 sInfo = sInfo & " | "
             End Try
-
-            sInfo = EscapeSqlText(u, sInfo)
 
             Dim sFoldPath As String
 
