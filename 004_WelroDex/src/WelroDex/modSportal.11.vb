@@ -179,6 +179,7 @@ Partial Public Module modSportal
             Call Run_SportalSqlCmd(SQLBatch)
 
         Catch ex As Exception
+            Return False
         End Try
 
         Return True
