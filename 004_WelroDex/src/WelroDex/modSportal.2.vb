@@ -124,9 +124,9 @@ Partial Public Module modSportal
         NoOfWeekends = 0
         DateCheck = FromDate
         Do While DateCheck <= ToDate
-            ' The day names come from the current culture, so a match needs English day names.
-            If DateCheck.ToString("dddd") = "Saturday" Or
-            DateCheck.ToString("dddd") = "Sunday" Then
+            ' The day of week is read directly, so the current culture does not affect the match.
+            If DateCheck.DayOfWeek = DayOfWeek.Saturday Or
+            DateCheck.DayOfWeek = DayOfWeek.Sunday Then
                 DateCheck = DateCheck.AddDays(1)
                 DateCheck = DateCheck.AddDays(1)
                 NoOfWeekends = NoOfWeekends + 1
