@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports WelroDex.Cloud.Session
 
 Namespace WelroDex
@@ -197,10 +198,9 @@ Partial Public Module modSportal
         Sql = Sql.Replace("@SITECODE", EscapeSqlText(_dataUtils, SiteCode))
         Sql = Sql.Replace("@STAFFCODES", staffcodes)
 
-        ' Dates are substituted as text. ToString without a culture uses the current culture's
-        ' month abbreviation.
-        Sql = Sql.Replace("@PERIODSTART", mTimesheetAPIv2_0.StartDate.ToString("dd-MMM-yyyy"))
-        Sql = Sql.Replace("@PERIODEND", mTimesheetAPIv2_0.EndDate.ToString("dd-MMM-yyyy"))
+        ' Dates are substituted as text, using the invariant culture's month abbreviation.
+        Sql = Sql.Replace("@PERIODSTART", mTimesheetAPIv2_0.StartDate.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture))
+        Sql = Sql.Replace("@PERIODEND", mTimesheetAPIv2_0.EndDate.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture))
         Dim dt As DataTable = Get_SportalTable(Sql)
         If dt Is Nothing OrElse dt.Rows.Count = 0 Then
             Return c
