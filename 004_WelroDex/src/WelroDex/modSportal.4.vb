@@ -217,11 +217,8 @@ Partial Public Module modSportal
         Dim Result As Integer
 
         Dim FltData As DataTable = Nothing
-        Dim RequestNo As String
 
-        RequestNo = "0"
-
-        Dim SqlT As String = "select count(*) as CountThem from Roster_Leave_Request left join Roster_Leave_Request_Details as Header on Header.Request_Id = Roster_Leave_Request.Request_Id " & RequestNo &
+        Dim SqlT As String = "select count(*) as CountThem from Roster_Leave_Request left join Roster_Leave_Request_Details as Header on Header.Request_Id = Roster_Leave_Request.Request_Id " &
 "where (Roster_Leave_Request.site = '" & Replace(Forsite, "'", "''") & "') and (Roster_Leave_Request.request_type = 'LEAVE REQUEST') " &
 "and (Roster_Leave_Request.request_status in ('Pending','New','Parsed')) and (Header.line_no = 1)"
 
