@@ -31,7 +31,7 @@ Partial Public Module modSportal
 
         If _comodFiles.GarviDex.FortnightlyRoster = True Then
             buf += "<table border='1' style='font-family:Courier New;font-size:10pt ' width='100%' >" & vbCrLf
-            buf += "<tr style='background-color:{BACKCOLOUR}'><td colspan='3' align='center'>{FULLNAME}</td></tr>"
+            buf += "<tr bgcolor='#00FF00'><td colspan='3' align='center'>{FULLNAME}</td></tr>"
             buf += "{DATAROWS}"
             buf += "</table>"
         Else
@@ -41,9 +41,9 @@ Partial Public Module modSportal
 
         Dim sDataRow As String = ""
         If _comodFiles.GarviDex.FortnightlyRoster = True Then
-            sDataRow = "<tr><td width='100'>{WEEKDAY}&nbsp;{WEEKENDING}<br/>&nbsp;&nbsp;&nbsp;{WEEKENDING2}</td><td align='center'>{SPLITTIME}<br/>{SPLITTIME2}</td></tr>"
+            sDataRow = "<tr style='background-color:{BACKCOLOUR}'><td width='100'>{WEEKDAY}&nbsp;{WEEKENDING}<br/>&nbsp;&nbsp;&nbsp;{WEEKENDING2}</td><td align='center'>{SPLITTIME}<br/>{SPLITTIME2}</td></tr>"
         Else
-            sDataRow = "<tr><td width='100'>{WEEKDAY}&nbsp;{WEEKENDING}</td><td align='center'>{SPLITTIME}</td></tr>"
+            sDataRow = "<tr style='background-color:{BACKCOLOUR}'><td width='100'>{WEEKDAY}&nbsp;{WEEKENDING}</td><td align='center'>{SPLITTIME}</td></tr>"
         End If
 
         Dim clsRow As clRoster.clRow = clProws(0)
@@ -292,7 +292,7 @@ Partial Public Module modSportal
             ' such as < or & in the data cannot break the request markup.
             sXml &= "</D_user_code><D_blob>" & EncodeUrl(BlobID)
             sXml &= "</D_blob><F_action>" & EncodeUrl(BlobAction.ToString)
-            sXml &= "</F_action><PAYLOAD>" & EncodeUrl(BlobData)
+            sXml &= "</F_action><PAYLOAD>" & EncodeUrl(BlobData) & "</PAYLOAD>"
             oRet = .RunAPIQuery(sXml, clsSportalAPI_Base.eApiCallType.EndPoint, clsSportalAPI_Base.eReturnAs.XmlString, 2)
         End With
 
