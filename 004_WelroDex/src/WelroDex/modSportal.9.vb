@@ -26,11 +26,7 @@ Partial Public Module modSportal
         For Each BatchLine As String In EndPointBatchList
             SQLText = SQLText & tab & BatchLine
         Next
-        Sportal.RunAPIQuery(SQLText, clsSportalAPI_Base.eApiCallType.EndPoint, clsSportalAPI_Base.eReturnAs.TabString, 0)
-
-        For Each SQLText In EndPointBatchList
-            res = Sportal.RunAPIQuery(SQLText, clsSportalAPI_Base.eApiCallType.EndPoint, clsSportalAPI_Base.eReturnAs.TabString, 0)
-        Next
+        res = Sportal.RunAPIQuery(SQLText, clsSportalAPI_Base.eApiCallType.EndPoint, clsSportalAPI_Base.eReturnAs.TabString, 0)
 
         EndPointBatchList.Clear()
 
@@ -184,7 +180,7 @@ Partial Public Module modSportal
         SQL = "WITH Sites As (SELECT DISTINCT LEFT(RW.SiteCode,2)Agency,RW.SiteCode "
         SQL = SQL & vbCrLf & "FROM RecentlyUsedReports RW "
         SQL = SQL & vbCrLf & "WHERE RW.ForUser =" & util.Squote(ForUser)
-        SQL = SQL & vbCrLf & "  AND RW.sitecode in ('1','22'))"
+        SQL = SQL & vbCrLf & "  AND RW.sitecode in (" & SiteListStr & "))"
         SQL = SQL & vbCrLf & " SELECT S.SiteCode,Rep.Agency,d.Division,Rep.Report,Rep.GroupName,Rep.Parameters,Rep.UserName" &
             vbCrLf & " ,VPTx.ReportOrder,Rep.IsForced" &
             vbCrLf & "FROM VisiblePayTypeReports VPTx" &
@@ -220,9 +216,11 @@ Partial Public Module modSportal
 
         Dim SportalAPI As New clsSportalAPI(WhichSportalServer, True, 600000)
 
-        SportalAPI.RunAPIQuery(SQLText, clsSportalAPI_Base.eApiCallType.SqlCommand, clsSportalAPI_Base.eReturnAs.TabString, 2)
+        Dim res As Object = SportalAPI.RunAPIQuery(SQLText, clsSportalAPI_Base.eApiCallType.SqlCommand, clsSportalAPI_Base.eReturnAs.TabString, 2)
 
-        Return True
+        If res Is Nothing Then Return False
+        If TypeOf res Is Byte() Then res = Encoding.Default.GetString(CType(res, Byte()))
+        Return TypeOf res Is String AndAlso CStr(res) <> "ERROR|@@@"
     End Function
 End Module
 End Namespace
