@@ -78,50 +78,58 @@ Partial Public Module modSportal
 
     Public Function GetNationalPublicHolidaysFromSportal() As List(Of Date)
 
-        ' Up to three attempts with a 40 ms pause between them. With no network it returns an
-        ' empty list at once and makes no retry.
-        For I As Integer = 1 To 3
+        Dim AllYears As List(Of Date) = New List(Of Date)
 
-            If Not My.Computer.Network.IsAvailable Then
+        For Each ForYear As Integer In New Integer() {Now.Year, Now.Year + 1}
 
-                Return New List(Of Date)
+            ' Up to three attempts per year with a 40 ms pause between them. With no network it
+            ' returns what is loaded so far at once and makes no retry.
+            For I As Integer = 1 To 3
 
-            End If
+                If Not My.Computer.Network.IsAvailable Then
 
-            Dim dWithSunMIDs As List(Of Date) = New List(Of Date)
-
-            Dim dWithOutSunMIDs As List(Of Date) = New List(Of Date)
-
-            Dim dwWithOutSunMIDsJSON As String = ""
-
-            Dim sUsername As String = Cloud.Session.modSession.Username
-
-            ' Asks for the current year only, so holidays in the next year are not in this list.
-            Dim strAsUrl As String = "http://api.sportal.example/api/?username=API_USERNAME&key=API_KEY&data={""username"":""" & sUsername & """,""data_request"":""national_public_holidays_" & Now.Year.ToString & "_without_sunmids""}"
-
-            If Global.RemoteRequests.RequestHelper.TrySendRequest(strAsUrl, "NationalPublicHolidaysWithoutSunMIDs.TXT", dwWithOutSunMIDsJSON, "", "") Then
-
-                dWithOutSunMIDs = CType(JSONUtils.JSON_Deserialise(dwWithOutSunMIDsJSON, GetType(List(Of Date))), List(Of Date))
-
-                Return dWithOutSunMIDs
-
-            Else
-
-                If I < 3 Then
-
-                    Thread.Sleep(40)
-
-                Else
-
-                    Return New List(Of Date)
+                    Return AllYears
 
                 End If
 
-            End If
+                Dim dWithSunMIDs As List(Of Date) = New List(Of Date)
+
+                Dim dWithOutSunMIDs As List(Of Date) = New List(Of Date)
+
+                Dim dwWithOutSunMIDsJSON As String = ""
+
+                Dim sUsername As String = Cloud.Session.modSession.Username
+
+                ' Asks for ForYear only; the outer loop covers this year and next year.
+                Dim strAsUrl As String = "http://api.sportal.example/api/?username=API_USERNAME&key=API_KEY&data=" & Uri.EscapeDataString("{""username"":""" & sUsername.Replace("\", "\\").Replace("""", "\""") & """,""data_request"":""national_public_holidays_" & ForYear.ToString & "_without_sunmids""}")
+
+                If Global.RemoteRequests.RequestHelper.TrySendRequest(strAsUrl, "NationalPublicHolidaysWithoutSunMIDs.TXT", dwWithOutSunMIDsJSON, "", "") Then
+
+                    dWithOutSunMIDs = CType(JSONUtils.JSON_Deserialise(dwWithOutSunMIDsJSON, GetType(List(Of Date))), List(Of Date))
+
+                    AllYears.AddRange(dWithOutSunMIDs)
+
+                    Exit For
+
+                Else
+
+                    If I < 3 Then
+
+                        Thread.Sleep(40)
+
+                    Else
+
+                        Return AllYears
+
+                    End If
+
+                End If
+
+            Next
 
         Next
 
-        Return New List(Of Date)
+        Return AllYears
 
     End Function
 
