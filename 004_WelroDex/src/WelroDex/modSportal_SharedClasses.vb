@@ -40,18 +40,19 @@ Module modSportal_SharedClasses
             WebClient.UseDefaultCredentials = True ' Uses NTLM or Kerberos to authenticate
 
             Try
-                WebClient.OpenRead(Tester)
+                WebClient.OpenRead(Tester).Close()
             Catch ex As System.Net.WebException
                 ex.Message.Contains(StringTable.StringTable.GetMessageText(88406))
             End Try
 
             If CheckForAuthentication Then
                 Try
-                    WebClient.OpenRead(Tester)
+                    WebClient.OpenRead(Tester).Close()
                 Catch ex As System.Net.WebException
                     ex.Message.Contains(StringTable.StringTable.GetMessageText(88406))
                 End Try
             End If
+            WebClient.Dispose()
         End If
 
         Return _Result
@@ -345,6 +346,9 @@ Module modSportal_SharedClasses
                 ShiftStaffCode = tmpAllshifts(i).StaffCode
                 If StaffCode = "" OrElse StaffCode = ShiftStaffCode Then
                     staffcheck = GetMongoListItemByCode(ShiftStaffCode, AllStaff)
+                    If staffcheck Is Nothing Then
+                        staffcheck = New StaffListItem
+                    End If
                     If tmpAllshifts(i).Splits.Count > 0 Then
                         For s_split = 0 To tmpAllshifts(i).Splits.Count - 1
                             Dim evt As vCalendar.vEvent
