@@ -324,7 +324,7 @@ EndProc:
                         ' to excess. For example, 600 role minutes against 480 manual minutes
                         ' leave the day at 0 with 120 still to take off.
                         If inRole > manualMins Then
-                            excess = (inRole - manualMins)
+                            excess += (inRole - manualMins)
                             series(0).Values(dayIndex) = 0
                         Else
                             series(0).Values(dayIndex) = (manualMins - inRole)
@@ -348,7 +348,7 @@ EndProc:
                 End If
             Else
                 For dayIndex As Integer = 0 To If(weekOnly = False, 13, 6)
-                    series(0).Values(dayIndex) = staff.ManualMins(_comodMain.ConvertDayIndexToMondayBasedDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, dayIndex))
+                    series(0).Values(dayIndex) = staff.ManualMins(_comodMain.ConvertDayIndexToMondayBasedDayIndex(_comodFiles.GarviDex.StartingWeekDayIndex, dayIndex) + If(dayIndex > 6, 7, 0))
                 Next
             End If
         End If
