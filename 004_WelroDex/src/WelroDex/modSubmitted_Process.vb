@@ -178,6 +178,7 @@ Partial Public Module modSubmitted
                         For partIx = 0 To dayPHParts(0).Count - 1
                             If dayPHParts(0)(partIx).OverlapMinutes(New clPeriod(New clTime(0), New clTime(1440))) = 0 Then
                                 lastPHParts.RemoveAt(phIx)
+                                Exit For
                             End If
                         Next
                     End If
