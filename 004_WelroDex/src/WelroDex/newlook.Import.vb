@@ -166,7 +166,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
                                         Count = _comodFiles.Depts.Items.IndexOfMYOBJob(ImportJobID)
                                     End If
                                 End If
-                                If Count = -1 Then uctGridImport.usrRows.Add(TaskList(i).ProjectID.value, True, DisplayName, ImportJobID)
+                                If Count = -1 Then uctGridImport.usrRows.Add(TaskList(i).id, True, DisplayName, ImportJobID)
                             Else
                                 Count = _comodFiles.SiteSettings.Allowances.IndexOf(DisplayName)
                                 If Count = -1 Then
