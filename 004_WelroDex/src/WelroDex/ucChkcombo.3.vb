@@ -54,7 +54,6 @@ Partial Public Class ucChkcombo
       newwidth = CInt(newwidth * 1.05)
       NewHeight += newwidth
 
-      NewHeight += BottomPanel.Height
       If _showSelectAll Then NewHeight += _chkToggleAll.Height
       BottomPanel.Visible = _allowResizing
       If _allowResizing Then NewHeight += BottomPanel.Height
@@ -87,9 +86,9 @@ Partial Public Class ucChkcombo
 
   Public Sub Collapse()
     PopBackIntoParent()
-    AnnounceCollapseChanged()
     _isLayoutLocked = False
     _isExpanded = False
+    AnnounceCollapseChanged()
     ResizeMe()
     _hasPendingChange = False
   End Sub
