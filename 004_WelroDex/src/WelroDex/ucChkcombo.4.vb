@@ -216,7 +216,7 @@ Partial Public Class ucChkcombo
             End If
             ' Keeps the bottom edge 5 pixels inside the parent, e.g. client height 400 and Top 150
             ' give at most 245.
-            If Me.Height >= Parent.ClientSize.Height - Me.Top Then
+            If Me.Height > Parent.ClientSize.Height - Me.Top - 5 Then
                 Me.Height = Parent.ClientSize.Height - Me.Top - 5
             End If
             BottomPanel.Height = _bottomPanelHeight
