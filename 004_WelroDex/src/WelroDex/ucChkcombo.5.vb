@@ -17,6 +17,7 @@ Partial Public Class ucChkcombo
         gBrush = New LinearGradientBrush(rect, colorTop, colorBottom, LinearGradientMode.Vertical)
 
         e.Graphics.FillRectangle(gBrush, rect)
+        gBrush.Dispose()
     End Sub
 
     Private Sub PaintPlaceholder(sender As Object, e As PaintEventArgs)
