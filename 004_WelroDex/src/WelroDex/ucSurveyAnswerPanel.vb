@@ -166,7 +166,9 @@ Public Class ucSurveyAnswerPanel
 
         ' Size the heading to fit the wrapped question text
         lblQno.Width = pnlQtextHolder.Width - 200
-        TextSize = lblQno.CreateGraphics().MeasureString(lblQno.Text, lblQno.Font)
+        Using g As Graphics = lblQno.CreateGraphics()
+            TextSize = g.MeasureString(lblQno.Text, lblQno.Font)
+        End Using
         lblQno.BringToFront()
         ' This estimates wrapped lines from one unwrapped measurement. CInt rounds to nearest, so
         ' 900 px of text in a 400 px label gives CInt(2.25) = 2 lines.
@@ -261,7 +263,16 @@ Public Class ucSurveyAnswerPanel
                         End If
                     Next
                     isValid = CheckboxInputIsValid
-                ' Multiple-choice and message questions always pass, even when Required is set.
+                Case SurveyQuestion.QuestionTypes.MultipleChoice
+                    ' At least one check box must be ticked
+                    isValid = False
+                    For Each ctl As Object In pnlMultiChoice.Controls
+                        If TypeOf (ctl) Is CheckBox AndAlso CType(ctl, CheckBox).Checked Then
+                            isValid = True
+                            Exit For
+                        End If
+                    Next
+                ' Message questions always pass, even when Required is set.
                 Case Else
                     isValid = True
             End Select
