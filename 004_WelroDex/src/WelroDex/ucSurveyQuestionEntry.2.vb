@@ -84,7 +84,8 @@ Partial Public Class ucSurveyQuestionEntry
     End Sub
 
     Private Sub RemoveSelectedOption(sender As Object, e As EventArgs)
-        ' Requires a selected option; with no selection, Item(0) throws.
+        ' With no selected option, nothing is removed.
+        If lvOptions.SelectedItems.Count <= 0 Then Exit Sub
         Dim SubQuestionForOption As String = lvOptions.SelectedItems.Item(0).Text
 
         Dim queue As New List(Of ListViewItem)
