@@ -9,6 +9,7 @@ Public Class ucTopPanel
     Private MoveYDiff As Integer
     Private MovingTimer As Timer = New Timer()
     Private MovingLocation As Point
+    Private MovingSource As Control
     Public Sub New(ByVal AttachToForm As Form)
         MyBase.New()
 
@@ -72,6 +73,7 @@ Public Class ucTopPanel
         AddHandler Me.lblcaption.DoubleClick, AddressOf MinMax
         AddHandler Me.MainToolStrip.DoubleClick, AddressOf MinMax
 
+        Dim OriginalBorderStyle As Windows.Forms.FormBorderStyle = Me.ParentForm.FormBorderStyle
         Me.ParentForm.FormBorderStyle = Windows.Forms.FormBorderStyle.None
         Me.cmdMax.Visible = Me.ParentForm.MaximizeBox
         Me.cmdMin.Visible = Me.ParentForm.MinimizeBox
@@ -82,7 +84,7 @@ Public Class ucTopPanel
         End If
 
         If Me.ParentForm Is Nothing Then Exit Sub
-        If Me.ParentForm.FormBorderStyle = Windows.Forms.FormBorderStyle.Fixed3D Then
+        If OriginalBorderStyle = Windows.Forms.FormBorderStyle.Fixed3D Then
             Me.cmdMax.Visible = False
             Me.cmdMin.Visible = False
         End If
@@ -118,6 +120,7 @@ Public Class ucTopPanel
     Private Sub MoveWindowDownHandler(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
         If e.Button <> Windows.Forms.MouseButtons.Left Then Exit Sub
         MovingWindow = True
+        MovingSource = CType(sender, Control)
         ' e.X is relative to this control, which is docked at the form's top-left, so these diffs
         ' are the grab point. Later moves shift the form by the change from it: grabbed at x=100,
         ' moved to x=130, and the form moves 30 right.
@@ -221,10 +224,11 @@ Public Class ucTopPanel
         ' The timer re-arms only while the left button is held, so releasing it ends the polling.
         If (Control.MouseButtons And Windows.Forms.MouseButtons.Left) <> 0 Then
             Dim FakeDrop As MouseEventArgs
+            Dim DropAt As Point = If(MovingSource, CType(Me, Control)).PointToClient(Control.MousePosition)
 
-            ' Screen position minus form and control offsets gives the control-relative
+            ' Screen position converted to the grabbing control's client coordinates gives the
             ' coordinates a real MouseMove would carry.
-            FakeDrop = New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, Control.MousePosition.X - Me.MyForm.Left - Me.Left, Control.MousePosition.Y - MyForm.Top - Me.Top, 0)
+            FakeDrop = New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, DropAt.X, DropAt.Y, 0)
 
             ActionMovingMouseHandler(FakeDrop)
             MovingTimer.Enabled = True
@@ -305,8 +309,8 @@ Public Class ucTopPanel
 
     Private Sub lblcaption_FontChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lblcaption.FontChanged
         Me.Height = Me.TotalSizes
-        Me.SendToBack()
         Me.BringToFront()
+        Me.SendToBack()
     End Sub
 
     Private Sub lblcaption_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lblcaption.TextChanged
