@@ -3,6 +3,8 @@ Public Class ucTopPanel2
     Private mDrag As Boolean
     Private mXPos As Integer
     Private mYPos As Integer
+    Private mDragSource As Control
+    Private mMoved As Boolean
 
 #Region " Maximise Restore code "
     Private RefForm As System.Windows.Forms.Form
@@ -28,6 +30,8 @@ Public Class ucTopPanel2
     Private Sub lblcaption_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If e.Button = Windows.Forms.MouseButtons.Left Then
             mDrag = True
+            mDragSource = CType(sender, Control)
+            mMoved = False
             mXPos = e.X
             mYPos = e.Y
             ' The form stays at half opacity until StopDrag.
@@ -84,10 +88,10 @@ Public Class ucTopPanel2
                     Else
                         mousePos = System.Windows.Forms.Cursor.Position
                         ' X >= 1 means the drop was not on the left edge. The stored size comes
-                        ' back only if the form was snapped.
+                        ' back only if the form was snapped and then moved.
                         If mousePos.X >= 1 Then
                             'dropped away from the edges: restore the size held
-                            If MaxFormWidth Then
+                            If MaxFormWidth AndAlso mMoved Then
                                 ShowMaxIcon(False)
                                 Me.ParentForm.Size = TextSize
                                 MaxFormWidth = False
@@ -150,10 +154,10 @@ Public Class ucTopPanel2
                     ' restored width. The top goes 20 px above the cursor, which keeps the cursor
                     ' inside the strip.
                     ourform.Location = New Point(CInt(System.Windows.Forms.Cursor.Position.X - widthpercent * ourform.Width), System.Windows.Forms.Cursor.Position.Y - 20)
-                    ' The drag start is set again as the cursor's offset from the form's top-left,
-                    ' because the form moved under the cursor.
-                    mXPos = System.Windows.Forms.Cursor.Position.X - Me.Parent.Left
-                    mYPos = System.Windows.Forms.Cursor.Position.Y - Me.Parent.Top
+                    ' The drag start is set again as the cursor's offset from the drag source's
+                    ' top-left, because the form moved under the cursor.
+                    mXPos = mDragSource.PointToClient(System.Windows.Forms.Cursor.Position).X
+                    mYPos = mDragSource.PointToClient(System.Windows.Forms.Cursor.Position).Y
                     ShowMaxIcon(False)
                 Else
                     Dim newPosition As Point
@@ -162,6 +166,7 @@ Public Class ucTopPanel2
                     newPosition.X = RefForm.Location.X + (e.X - mXPos)
                     newPosition.Y = RefForm.Location.Y + (e.Y - mYPos)
                     StartDragCheck(newPosition)
+                    If newPosition <> RefForm.Location Then mMoved = True
                     RefForm.Location = newPosition
                 End If
             End If
@@ -292,9 +297,9 @@ Public Class ucTopPanel2
         ' the button is released it stays off until the next move.
         DragCheckTimer.Enabled = False
         If (Control.MouseButtons And Windows.Forms.MouseButtons.Left) <> Windows.Forms.MouseButtons.None Then
-            ' The coordinates are relative to this control. The form has no border after DoSetup,
-            ' so its client origin is its top-left corner.
-            Dim dragArgs As New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, MousePosition.X - RefForm.Left - Me.Left, MousePosition.Y - RefForm.Top - Me.Top, 0)
+            ' The coordinates are relative to the control the drag started on, matching the
+            ' drag start.
+            Dim dragArgs As New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, mDragSource.PointToClient(MousePosition).X, mDragSource.PointToClient(MousePosition).Y, 0)
             If TypeOf Me.Parent Is Global.System.Windows.Forms.Form Then
                 ' While the form is maximised, polling goes on without moving the form.
                 If CType(Me.Parent, Global.System.Windows.Forms.Form).WindowState = FormWindowState.Maximized Then
