@@ -81,9 +81,9 @@ Public Class ucfwrapper
     ''' it.
     ''' </summary>
     Private Sub frmTempSize(ByVal sender As Object, ByVal e As EventArgs) Handles _rtnr.Tick
-        ' The form's size is taken from the cursor's screen coordinates, so a cursor at (800, 600)
-        ' gives an 800 x 600 form.
-        form2wrap.Size = CType(MousePosition, Size)
+        ' The form's size is the cursor's screen position less the form's location, so a cursor at
+        ' (800, 600) over a form at (100, 50) gives a 700 x 550 form.
+        form2wrap.Size = New Size(MousePosition.X - form2wrap.Location.X, MousePosition.Y - form2wrap.Location.Y)
     End Sub
 
 #End Region
