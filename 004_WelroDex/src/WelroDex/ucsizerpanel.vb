@@ -33,8 +33,8 @@ Public Class ucsizerpanel
             ' Both axes must lie within the limits, or the whole step is skipped.
             If Delta.X >= _P.MinimumSize.Width AndAlso _
                Delta.Y >= _P.MinimumSize.Height Then
-                If Delta.X <= _P.MaximumSize.Width AndAlso _
-                   Delta.Y <= _P.MaximumSize.Height Then
+                If (_P.MaximumSize.Width = 0 OrElse Delta.X <= _P.MaximumSize.Width) AndAlso _
+                   (_P.MaximumSize.Height = 0 OrElse Delta.Y <= _P.MaximumSize.Height) Then
                     _P.Size = Delta
                 End If
             End If
