@@ -48,7 +48,7 @@ Namespace WelroDex
                     ' A cell compares as a number only when both cells are numeric, so "10" sorts
                     ' after "9"; a number paired with text falls through to a text comparison.
                     If IsNumeric(string_x) And IsNumeric(string_y) Then
-                        result = Val(string_x).CompareTo(Val(string_y))
+                        result = CDbl(string_x).CompareTo(CDbl(string_y))
                     ElseIf (IsDate(string_x) And IsDate(string_y)) Then
                         ' Parsing uses the current culture, the same one IsDate checked against.
                         result = DateTime.Parse(string_x).CompareTo(DateTime.Parse(string_y))
@@ -58,7 +58,7 @@ Namespace WelroDex
                 Else
                     ' Descending swaps the operands instead of negating the result.
                     If IsNumeric(string_x) And IsNumeric(string_y) Then
-                        result = Val(string_y).CompareTo(Val(string_x))
+                        result = CDbl(string_y).CompareTo(CDbl(string_x))
                     ElseIf (IsDate(string_x) And IsDate(string_y)) Then
                         result = DateTime.Parse(string_y).CompareTo(DateTime.Parse(string_x))
                     Else
