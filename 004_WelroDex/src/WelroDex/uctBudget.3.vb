@@ -95,11 +95,11 @@ Partial Public Class uctBudget
             Else
                 lblWeeklyTotal.Text = Format(WeeklyWage, "#,##0")
             End If
-            lblCostPerHour.Text = Format(weeklyCostPerHr, "{0:#,0.00}")
+            lblCostPerHour.Text = Format(weeklyCostPerHr, "#,0.00")
             lblDollar.Text = CStr(GetLocalizedText(226180))
         Else
             ' The wage amount is appended only for users allowed to see financials.
-            lblWeeklyTotal.Text = Format(weeklyCostPerHr, "{0:#,0.00}") & If(IsPermissionAllowed(_comodFiles.Access, enumUserPerm.SEE_FINANCIALS), " ($ " & Format(WeeklyWage, "#,##0") & ")", "")
+            lblWeeklyTotal.Text = Format(weeklyCostPerHr, "#,0.00") & If(IsPermissionAllowed(_comodFiles.Access, enumUserPerm.SEE_FINANCIALS), " ($ " & Format(WeeklyWage, "#,##0") & ")", "")
             lblWeeklyTotalHeading.Text = "Roster Total " & IIf(_comodFiles.GarviDex.FortnightlyRoster, "Fortnight: ", "Week: ")
             lblWeeklyTotal.Left = lblWeeklyTotal.Parent.Width - 10 - lblWeeklyTotal.Width
             lblWeeklyTotalHeading.Left = lblWeeklyTotal.Left - lblWeeklyTotalHeading.Width
