@@ -237,6 +237,8 @@ Partial Public Class uctBudget
 
         End If
 
+        lsBudgetString = WageOfTotal(lsBudgetString)
+
         ' Parsed with currency style, so a total shown with a currency symbol and group separators
         ' still converts.
         If CSng(updMaxBudget.Value) < Single.Parse(lsBudgetString, Globalization.NumberStyles.Currency) Then
@@ -255,6 +257,23 @@ Partial Public Class uctBudget
         ShowAlert(False)
 
     End Sub
+
+    ' In the timesheet view the total shows hours followed by the bracketed wage; only the wage
+    ' is compared against the budget.
+    Private Function WageOfTotal(ByVal lsTotal As String) As String
+
+        Dim liBracket As Integer = lsTotal.IndexOf("("c)
+
+        If radTimesheet.Checked AndAlso liBracket >= 0 AndAlso lsTotal.TrimEnd().EndsWith(")") Then
+
+            lsTotal = lsTotal.TrimEnd()
+            Return lsTotal.Substring(liBracket + 1, lsTotal.Length - liBracket - 2)
+
+        End If
+
+        Return lsTotal
+
+    End Function
 
 End Class
 End Namespace
