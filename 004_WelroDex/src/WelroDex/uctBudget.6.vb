@@ -4,6 +4,8 @@ Namespace WelroDex
 Partial Public Class uctBudget
     Inherits System.Windows.Forms.UserControl
 
+    Private _skipTotals As Boolean
+
 #Region "Grid"
     Private Sub SetGridStyle()
         Dim intRow As Integer
@@ -21,7 +23,9 @@ Partial Public Class uctBudget
 
         ' Totals are added before styling so the shading loop can skip their node rows and
         ' AutoSizeCols measures them too.
-        ShowTotals()
+        If Not _skipTotals Then
+            ShowTotals()
+        End If
 
         With CType(grdCosting, C1.Win.C1FlexGrid.C1FlexGrid)
 
@@ -180,7 +184,12 @@ Partial Public Class uctBudget
     ''' Row order has changed, so shading by row index is applied again.
     ''' </summary>
     Public Sub grdCosting_AfterSort(sender As Object, e As C1.Win.C1FlexGrid.SortColEventArgs)
-        SetGridStyle()
+        _skipTotals = True
+        Try
+            SetGridStyle()
+        Finally
+            _skipTotals = False
+        End Try
 
     End Sub
 
