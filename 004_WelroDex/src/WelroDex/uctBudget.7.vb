@@ -82,6 +82,7 @@ Partial Public Class uctBudget
             oRowDetail = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
             If grdCosting.Rows(iRow).Visible Then
                 For iCol As Integer = grdCosting.Cols.Fixed To grdCosting.Cols.Count - 1
+                    If Not grdCosting.Cols(iCol).Visible Then Continue For
                     ' Blank and DBNull cells print as empty text so they never reach Format.
                     If IsDBNull(grdCosting(iRow, iCol)) OrElse grdCosting(iRow, iCol) Is Nothing Then
                         oRowDetail.Cells.AddText("")
@@ -106,19 +107,22 @@ Partial Public Class uctBudget
             ElseIf grdCosting.Cols(iCol).Name.Contains(CStr(GetLocalizedText(29224))) Then
                 oSection.ApplyColumnStyle(iCol, modPrint.enumTextAlignment.MiddleLeft, If(_comodFiles.GarviDex.FortnightlyRoster, 10, 14), FontStyle.Bold)
             ElseIf grdCosting.Cols(iCol).Name.Contains(StringTable.StringTable.GetMessageText(319360)) Then
-                oSection.ApplyColumnStyle(1, modPrint.enumTextAlignment.MiddleLeft, If(_comodFiles.GarviDex.FortnightlyRoster, 10, 14), FontStyle.Regular)
+                oSection.ApplyColumnStyle(iCol, modPrint.enumTextAlignment.MiddleLeft, If(_comodFiles.GarviDex.FortnightlyRoster, 10, 14), FontStyle.Regular)
             ElseIf iCol >= 2 Then
                 oSection.ApplyColumnStyle(iCol, modPrint.enumTextAlignment.MiddleRight, If(_comodFiles.GarviDex.FortnightlyRoster, 10, 14), FontStyle.Regular, clPrintData.enumBorders.LEFT)
             End If
         Next iCol
 
         'Style the group rows
+        Dim iPrintRow As Integer = 0
         For iRow As Integer = grdCosting.Rows.Fixed To grdCosting.Rows.Count - 1
+            If Not grdCosting.Rows(iRow).Visible Then Continue For
             If grdCosting.Rows(iRow).IsNode Then
-                ' Section rows start at zero, so the fixed grid rows are subtracted from the row
-                ' index.
-                oSection.ApplyRowStyle(iRow - grdCosting.Rows.Fixed, modPrint.enumTextAlignment.MiddleRight, If(_comodFiles.GarviDex.FortnightlyRoster, 10, 14), FontStyle.Bold, clPrintData.enumBorders.LEFT)
+                ' Section rows start at zero and hold only visible rows, so the count of visible
+                ' rows before this one gives its section row index.
+                oSection.ApplyRowStyle(iPrintRow, modPrint.enumTextAlignment.MiddleRight, If(_comodFiles.GarviDex.FortnightlyRoster, 10, 14), FontStyle.Bold, clPrintData.enumBorders.LEFT)
             End If
+            iPrintRow += 1
         Next iRow
 
         Return oPrintData
