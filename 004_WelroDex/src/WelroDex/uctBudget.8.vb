@@ -365,7 +365,7 @@ Partial Public Class uctBudget
                                 WageTotal += staffWages(c)
                                 FixedMinutes(c) += staffMinutes(c)                      ' management can see wages so no problem giving minutes here too
                                 FixedCosts(c) += staffWages(c)
-                            ElseIf Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso Not StaffRosterHelpers.IsHiddenFromNonAdmins(staff(iindex)) Then
+                            ElseIf Access.Allowed(enumUserPerm.SEE_FINANCIALS) AndAlso (iindex = -1 OrElse Not StaffRosterHelpers.IsHiddenFromNonAdmins(staff(iindex))) Then
                                 WageTotal += staffWages(c)
                                 FixedMinutes(c) += staffMinutes(c)                      ' management can see wages so no problem giving minutes here too
                                 FixedCosts(c) += staffWages(c)
