@@ -52,6 +52,7 @@ Public Class uctCalendar
         mHighlightColour = If(_UseNewLook, NewLook.Colours.modNewLookColours.SELECTED_ROW, SystemColors.Highlight)
         mOnLeaveBrush = Brushes.DarkSlateBlue
         mPubHolBrush = Brushes.DarkRed
+        mHighlightDateBrush = New SolidBrush(mHighlightColour)
         mCellBrush = If(_UseNewLook, New SolidBrush(NewLook.Colours.modNewLookColours.GRID_LINE), Brushes.White)
         mWeekendBrush = If(_UseNewLook, New SolidBrush(NewLook.Colours.modNewLookColours.GRID_LINE), Brushes.LightBlue)
         mWeekendAltBrush = If(_UseNewLook, New SolidBrush(NewLook.Colours.modNewLookColours.GRID_LINE), Brushes.DarkGray)
@@ -270,6 +271,9 @@ Public Class uctCalendar
 
     Private mboolIsMouseDown As Boolean
 
+    ''' <summary>Start date when the drag began</summary>
+    Private mDragStartDate As Date
+
     Private meEvent As EventHandler
 
     ''' <summary>
@@ -290,6 +294,8 @@ Public Class uctCalendar
                 miDragEndPoint = _comodMain.Clone(miDragBeginPoint)
 
                 mboolIsMouseDown = True
+
+                mDragStartDate = mStartDate
 
                 ' Any earlier timer is stopped and its handler removed, so only one timer drives
                 ' the drag.
@@ -312,7 +318,9 @@ Public Class uctCalendar
 
                 ' Draws straight away so the first cell shows as selected without waiting for a
                 ' paint.
-                _DrawCalendar(Me.CreateGraphics())
+                Using g As Graphics = Me.CreateGraphics()
+                    _DrawCalendar(g)
+                End Using
             End If
 
         Catch ex As Exception
@@ -380,7 +388,9 @@ Public Class uctCalendar
                 ' release is linear, so off-grid rows still give the right dates.
                 miDragBeginPoint.Y += 1
 
-                _DrawCalendar(Me.CreateGraphics())
+                Using g As Graphics = Me.CreateGraphics()
+                    _DrawCalendar(g)
+                End Using
 
             ElseIf MousePoint.Y >= miGridTop + GridHeight - 1 Then
                 ' Below the grid - scroll forward a row
@@ -407,7 +417,9 @@ Public Class uctCalendar
 
                 miDragBeginPoint.Y -= 1
 
-                _DrawCalendar(Me.CreateGraphics())
+                Using g As Graphics = Me.CreateGraphics()
+                    _DrawCalendar(g)
+                End Using
 
             Else
                 Dim HitPoint As Point = HitTest(MousePoint.X, MousePoint.Y)
@@ -423,7 +435,9 @@ Public Class uctCalendar
                 ' tick.
                 If miDragEndPoint.X <> NewEndPoint.X OrElse miDragEndPoint.Y <> NewEndPoint.Y Then
                     miDragEndPoint = _comodMain.Clone(NewEndPoint)
-                    _DrawCalendar(Me.CreateGraphics())
+                    Using g As Graphics = Me.CreateGraphics()
+                        _DrawCalendar(g)
+                    End Using
                 End If
             End If
 
@@ -455,9 +469,16 @@ Public Class uctCalendar
             Dim StartDate As Date = mStartDate.AddDays(StartPoint.Y * mDaysAcross + StartPoint.X)
             Dim EndDate As Date = mStartDate.AddDays(EndPoint.Y * mDaysAcross + EndPoint.X)
 
+            ' Scrolling during the drag changed only the field, so the new start is applied now.
+            If mStartDate <> mDragStartDate Then
+                _StartDate = mStartDate
+            End If
+
             RaiseEvent _DateRangeSelected(StartDate, EndDate)
 
-            _DrawCalendar(Me.CreateGraphics())
+            Using g As Graphics = Me.CreateGraphics()
+                _DrawCalendar(g)
+            End Using
         End If
     End Sub
 
@@ -571,6 +592,10 @@ Public Class uctCalendar
 
                 gr.FillRectangle(CellBrush, CellLeft + 1, CellTop + 1, CellW - 1, CellH - 1)
 
+                If IsInSelection(Col, Row) Then
+                    CellBrush.Dispose()
+                End If
+
                 ' Staff on leave
                 If _CountOfOnLeave IsNot Nothing Then
                     ' Indexed by the offset from _StartDate. A shorter array leaves later cells
@@ -609,9 +634,17 @@ Public Class uctCalendar
 
                 ' Compared as short date strings, so the time of day is ignored.
                 If CurrentDate.ToShortDateString() = Now.ToShortDateString() Then
-                    gr.DrawString(DateText, New Font(Me.Font, FontStyle.Bold), New SolidBrush(If(IsHoliday, Color.White, mTodayColour)), CellLeft + TextOffset, CellTop + 3)
+                    Using TodayFont As New Font(Me.Font, FontStyle.Bold), TodayBrush As New SolidBrush(If(IsHoliday, Color.White, mTodayColour))
+                        gr.DrawString(DateText, TodayFont, TodayBrush, CellLeft + TextOffset, CellTop + 3)
+                    End Using
                 Else
-                    gr.DrawString(DateText, DateFont, New SolidBrush(If(IsHoliday, Color.White, Color.Black)), CellLeft + TextOffset, CellTop + 3)
+                    Using TextBrush As New SolidBrush(If(IsHoliday, Color.White, Color.Black))
+                        gr.DrawString(DateText, DateFont, TextBrush, CellLeft + TextOffset, CellTop + 3)
+                    End Using
+                End If
+
+                If DateFont IsNot Me.Font Then
+                    DateFont.Dispose()
                 End If
 
             Next
@@ -619,6 +652,7 @@ Public Class uctCalendar
 
         ' Lines where the month changes
         If mDrawMonthLines Then
+            Dim MonthPen As New Pen(Brushes.Black, 3)
             For Row As Integer = 0 To mDaysDown - 1
                 For Col As Integer = 0 To mDaysAcross - 1
                     Dim CellDate As Date = mStartDate.AddDays(Row * mDaysAcross + Col)
@@ -628,16 +662,21 @@ Public Class uctCalendar
                     ' Thick line on the top edge when the cell above is in another month. It is
                     ' drawn after all the cells so the fills do not cover it.
                     If IsDifferentMonth(CellDate, Col, Row - 1) Then
-                        gr.DrawLine(New Pen(Brushes.Black, 3), LineX, LineY, LineX + CellWidth, LineY)
+                        gr.DrawLine(MonthPen, LineX, LineY, LineX + CellWidth, LineY)
                     End If
 
                     ' Same rule for the cell to the left, on the left edge.
                     If IsDifferentMonth(CellDate, Col - 1, Row) Then
-                        gr.DrawLine(New Pen(Brushes.Black, 3), LineX, LineY - 1, LineX, LineY + CellHeight + 1)
+                        gr.DrawLine(MonthPen, LineX, LineY - 1, LineX, LineY + CellHeight + 1)
                     End If
                 Next
             Next
+            MonthPen.Dispose()
         End If
+
+        DayNameBrush.Dispose()
+        SundayNameBrush.Dispose()
+        DayNameFont.Dispose()
 
         gr = Nothing
 
@@ -677,6 +716,7 @@ Public Class uctCalendar
             TextSize = a.MeasureString(StaffOnLeaveString, NamesFont)
 
             If CInt(TextSize.Width) > newRect.Width Then
+                NamesFont.Dispose()
                 NamesFont = New Font(Me.Font.FontFamily.Name, 8.25F)
             End If
 
@@ -684,6 +724,8 @@ Public Class uctCalendar
         Else
             a.DrawString(CStr(_CountOfOnLeave(intCurrentDate)), NamesFont, Brushes.White, newRect)
         End If
+
+        NamesFont.Dispose()
     End Sub
 
 
