@@ -95,7 +95,7 @@ Partial Public Class uctGrid
 					i = ColIndex - FirstItem
 
 					If i < _ownerGrid.mGrid.ColumnCount Then
-						_ownerGrid(ColIndex, RowIndex).Value = vals(ColIndex)
+						_ownerGrid(i, RowIndex).Value = vals(ColIndex)
 					End If
 				Next
 
@@ -175,7 +175,7 @@ Partial Public Class uctGrid
 					i = ColIndex - FirstItem
 
 					If i < _parentGrid.mGrid.ColumnCount Then
-						_parentGrid(ColIndex, _rowIndex).Value = vals(ColIndex)
+						_parentGrid(i, _rowIndex).Value = vals(ColIndex)
 					End If
 				Next
 
