@@ -81,26 +81,20 @@ Partial Public Class uctGrid
 
             If row1.Cells(colIndex).Value Is Nothing Then
                 If row2.Cells(colIndex).Value Is Nothing Then
-                    result = 0
+                    Return 0
                 Else
-                    result = -_sortDirection
+                    Return -_sortDirection
                 End If
             ElseIf row2.Cells(colIndex).Value Is Nothing Then
-                result = _sortDirection
+                Return _sortDirection
             End If
 
             ' The column index must be valid both for the row's cells and for _columns, because
             ' the same index is used for both.
             Select Case _columns(colIndex).Type
                 Case enumType.TEXT, enumType.COMBO, enumType.CHECKBOX, enumType.MULTILINE_TEXT, enumType.BUTTON, enumType.EDITABLE_COMBO
-                    Dim text1 As String = ""
-                    Dim text2 As String = ""
-                    If row1.Cells(colIndex).Value IsNot Nothing Then
-                        text1 = row1.Cells(colIndex).Value.ToString()
-                    End If
-                    If row2.Cells(colIndex).Value IsNot Nothing Then
-                        text2 = row2.Cells(colIndex).Value.ToString()
-                    End If
+                    Dim text1 As String = row1.Cells(colIndex).Value.ToString()
+                    Dim text2 As String = row2.Cells(colIndex).Value.ToString()
                     ' String.Compare is culture-sensitive. Multiplying by the direction flips the
                     ' order for descending.
                     result = String.Compare(text1, text2) * _sortDirection
@@ -138,16 +132,16 @@ Partial Public Class uctGrid
                 ' Every other type, meaning the NUMERIC_* values, compares as a number. A value
                 ' that fails conversion counts as 0, so it sorts among real zeros.
                 Case Else
-                    ' Single keeps only about 7 significant digits, so 16777216 and 16777217
-                    ' convert to the same value and compare as equal.
-                    Dim number1 As Single = 0
-                    Dim number2 As Single = 0
+                    ' Double keeps about 15 significant digits, so values such as 16777216 and
+                    ' 16777217 stay distinct.
+                    Dim number1 As Double = 0
+                    Dim number2 As Double = 0
                     Try
-                        number1 = CSng(row1.Cells(colIndex).Value)
+                        number1 = CDbl(row1.Cells(colIndex).Value)
                     Catch ex As Exception
                     End Try
                     Try
-                        number2 = CSng(row2.Cells(colIndex).Value)
+                        number2 = CDbl(row2.Cells(colIndex).Value)
                     Catch ex As Exception
                     End Try
                     If number1 <= number2 Then
