@@ -247,8 +247,10 @@ Partial Public Class uctGrid
                 ' This stops one short, because the last column is sized from the remainder below.
                 ' It relies on the grid holding at least as many columns as the column info list.
                 For Col As Integer = 0 To mGrid.mColInfo.Count - 2
-                    mGrid.Columns(Col).Width = CInt((mGrid.Width - 22) * (mGrid.mColInfo(Col).Width / PctTotal))
-                    RemainingPx -= mGrid.Columns(Col).Width
+                    If mGrid.Columns(Col).Visible Then
+                        mGrid.Columns(Col).Width = CInt((mGrid.Width - 22) * (mGrid.mColInfo(Col).Width / PctTotal))
+                        RemainingPx -= mGrid.Columns(Col).Width
+                    End If
                 Next
 
                 'Always fill the width: the last column takes what is left
