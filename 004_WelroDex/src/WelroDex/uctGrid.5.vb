@@ -46,9 +46,9 @@ DoNumeric:
                                 Dim dValue As Double = CDbl(e.Value)
                                 e.Value = Format(dValue, mask)
                             Else
-                                ' Any numeric type other than Double is formatted through Single.
-                                Dim sngValue As Single = CSng(e.Value)
-                                e.Value = Format(sngValue, mask)
+                                ' Any numeric type other than Double is formatted through Decimal.
+                                Dim decValue As Decimal = CDec(e.Value)
+                                e.Value = Format(decValue, mask)
                             End If
                         Else
                             ' Zero, display nothing.
@@ -93,7 +93,7 @@ DoNumeric:
             MoveEditBox(e.ColumnIndex, e.RowIndex)
             ' A read-only column forces read-only. Otherwise the cell's own setting applies.
             txtEdit.ReadOnly = If(Not mGrid.mColInfo(e.ColumnIndex).ReadOnly, Me(e.ColumnIndex, e.RowIndex).ReadOnly, True)
-            txtEdit.Text = mGrid.CurrentCell.Value.ToString
+            txtEdit.Text = Convert.ToString(mGrid.CurrentCell.Value)
             txtEdit.Visible = True
             txtEdit.Focus()
         End If
