@@ -19,6 +19,8 @@ Namespace WelroDex
             Dim i As Integer
 
             If mDragRow Is Nothing Then
+                DirectCast(sender, System.Windows.Forms.Timer).Stop()
+                DirectCast(sender, System.Windows.Forms.Timer).Dispose()
                 mtmrDragScroll = Nothing
                 Return
             End If
@@ -83,10 +85,16 @@ Namespace WelroDex
 
                             mDragRow = New CellContext(Me.mGrid.Rows(miRowToMove), Me.Name)
                             mtmrDragScroll = New System.Windows.Forms.Timer()
+                            AddHandler mtmrDragScroll.Tick, AddressOf mtmrDragScroll_Tick
                             mtmrDragScroll.Interval = 20
                             mtmrDragScroll.Enabled = True
                             ' Blocks until the drop or cancel, so the timer ticks during the drag.
                             mGrid.DoDragDrop(mDragRow, DragDropEffects.Move)
+                            If mtmrDragScroll IsNot Nothing Then
+                                mtmrDragScroll.Stop()
+                                mtmrDragScroll.Dispose()
+                                mtmrDragScroll = Nothing
+                            End If
 
                         End If
                     End If
