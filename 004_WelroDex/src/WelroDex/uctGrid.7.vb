@@ -85,6 +85,7 @@ Partial Public Class uctGrid
                 Catch ex As Exception
                 End Try
                 AddHandler cb.KeyUp, AddressOf Me.EditableCombo_KeyUp
+                RemoveHandler cb.SelectedIndexChanged, AddressOf Me.EditableCombo_SelectedIndexChanged
                 AddHandler cb.SelectedIndexChanged, AddressOf Me.EditableCombo_SelectedIndexChanged
             End If
         End If
@@ -120,7 +121,7 @@ Partial Public Class uctGrid
             Dim val As Object
             ' With no items, DropDownWidth is left unchanged.
             If col.Items.Count > 0 Then
-                Dim g As Graphics = Graphics.FromHwnd(IntPtr.Zero)
+                Dim g As Graphics
                 g = Me.mGrid.CreateGraphics
                 For Each val In col.Items
                     c = System.Convert.ToInt32(Math.Ceiling(g.MeasureString(CStr(val), Me.Font).Width))
@@ -128,6 +129,7 @@ Partial Public Class uctGrid
                         max = c
                     End If
                 Next
+                g.Dispose()
 
                 ' For example, if the widest item measures 93.2 px, it rounds up to 94, and 94 + 6
                 ' + 15 = 115.
