@@ -26,9 +26,9 @@ Partial Public Class uctGrid
 
         Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
             If keyData = Keys.Enter Then
-                ' mColInfo is indexed by column, so it needs an entry per column, and CurrentCell
-                ' must be set.
-                If mColInfo(Me.CurrentCell.ColumnIndex).Type = enumType.EDITABLE_COMBO Then
+                ' mColInfo is indexed by column, so it needs an entry per column; the lookup runs
+                ' only when CurrentCell is set.
+                If Me.CurrentCell IsNot Nothing AndAlso mColInfo(Me.CurrentCell.ColumnIndex).Type = enumType.EDITABLE_COMBO Then
                     'we will need to try and add this to the list.
                     msComboText = Trim(msComboText)
                     AddEditingItemToComboListIfRequired(True)
