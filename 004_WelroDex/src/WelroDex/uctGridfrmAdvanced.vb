@@ -172,6 +172,7 @@ Public Class uctGridfrmAdvanced
             For myCol = 0 To Me.grd.ColumnCount - 1
                 Me.grd.Rows(row - 1).Cells(myCol).Value = myRow(myCol)
             Next
+            Me.grd.CurrentCell = Me.grd.Rows(row - 1).Cells(col)
             Me.grd.Rows(row - 1).Cells(col).Selected = True
         End If
     End Sub
@@ -196,6 +197,7 @@ Public Class uctGridfrmAdvanced
             For myCol = 0 To Me.grd.ColumnCount - 1
                 Me.grd.Rows(row + 1).Cells(myCol).Value = myRow(myCol)
             Next
+            Me.grd.CurrentCell = Me.grd.Rows(row + 1).Cells(col)
             Me.grd.Rows(row + 1).Cells(col).Selected = True
         End If
     End Sub
