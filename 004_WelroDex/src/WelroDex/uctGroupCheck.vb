@@ -16,7 +16,7 @@ Public Class uctGroupCheck
     ''' Handles are used as keys because names can repeat, such as a textbox and a label sharing
     ''' one. Reading Handle creates the window handle if it does not exist yet.
     ''' </summary>
-    Protected miDisabledControls As List(Of IntPtr)
+    Protected miDisabledControls As New List(Of IntPtr)
 
     Public Event CheckedChanged(sender As Object, e As EventArgs)
 
