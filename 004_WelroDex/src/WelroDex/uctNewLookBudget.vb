@@ -80,7 +80,7 @@ Public Class uctNewLookBudget
         'Pre-select the previously selected department.
         If Me.cboDepartments.Items.Count > 0 Then
             If Not _comodFiles.GlobalSettings.Roster.MultiDepts Then
-                If _comodFiles.LocOpts.Roster.LastSelectedDepartments.Count > 0 Then
+                If _comodFiles.LocOpts.Roster.LastSelectedDepartments.Count = 1 Then
                     Me.cboDepartments.SelectedItem = _comodFiles.LocOpts.Roster.LastSelectedDepartments(0)
                 Else
                     Me.cboDepartments.SelectedIndex = 0
