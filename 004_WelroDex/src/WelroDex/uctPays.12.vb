@@ -28,7 +28,7 @@ Partial Class uctPays
         If mPays.Days(GetCurrentDayIndex()).Rows.Count > 0 Then
             For I = 0 To mPays.Days(GetCurrentDayIndex()).Rows.Count - 1
                 For J = 0 To mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits.Count - 1
-                    If mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits.Count - 1 > 0 Then
+                    If mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits.Count > 0 Then
                         oSplit = mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits(J)
                         If oSplit.Span.StartTime <> oSplit.Span.EndTime Then
                             ' An empty department filter lets every department count.
@@ -53,7 +53,9 @@ Partial Class uctPays
         _totalHoursLabel.Parent = pnlStaffCount
         _totalHoursLabel.AutoSize = True
         _totalHoursLabel.Text = "Hrs: " & CStr(lUseHours)
-        _totalHoursLabel.Font = New Font(_totalHoursLabel.Font, FontStyle.Bold)
+        If Not _totalHoursLabel.Font.Bold Then
+            _totalHoursLabel.Font = New Font(_totalHoursLabel.Font, FontStyle.Bold)
+        End If
         _totalHoursLabel.Size = New Size(_totalHoursLabel.Width, 20)
         ' Sits flush with the parent's right edge. With a parent width of 200 and a label width of
         ' 50, Left is 150.
@@ -252,7 +254,15 @@ Partial Class uctPays
             Else
                 gr.DrawString(strText, Me.Font, br, x, mroShift(Index).Bottom, src)
             End If
+
+            src.Dispose()
         Next
+
+        pnLine.Dispose()
+        pn.Dispose()
+        pnGrey.Dispose()
+        bg.Dispose()
+        br.Dispose()
 
         lclk = Nothing
     End Sub
