@@ -184,6 +184,7 @@ Partial Friend Class uctPays
 
       If TypeOf oCtl Is TimeStrip Then
         Me.Parent.Controls.Remove(CType(oCtl, Control))
+        CType(oCtl, Control).Dispose()
         Exit For
       End If
 
