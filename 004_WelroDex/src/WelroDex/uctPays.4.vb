@@ -70,7 +70,7 @@ Partial Friend Class uctPays
                                                      lDs, lNextSubmitted, True, True, False, False)
 
             lCRows = Nothing
-            lNextSubmitted = ConvertToclSubmittedForPrinting(RosterHelpers.RosterDate.AddDays(-7), lDs, False, lCRows)
+            lNextSubmitted = ConvertToclSubmittedForPrinting(RosterHelpers.RosterDate, lDs, False, lCRows)
 
             ' Shifts days 7-13 down into slots 0-6, so the current week occupies the first half of
             ' every row.
