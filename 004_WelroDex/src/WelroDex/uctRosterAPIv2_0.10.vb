@@ -26,7 +26,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         If mbRosterByEmployee Then
             If tbcRoster.SelectedTab IsNot Nothing OrElse (AppSettings.ControlHelpers.CaptureInProgress AndAlso NewLookDayStrip().ItemCount > 0) Then
-                If tbcRoster.SelectedTab.Name <> tabHours.Name Then
+                If tbcRoster.SelectedTab Is Nothing OrElse tbcRoster.SelectedTab.Name <> tabHours.Name Then
                     ' In the employee view each row is a day, so the count is 14 for a fortnightly
                     ' roster and 7 otherwise. On the hours tab the count stays 0 and the buttons
                     ' are left as they are.
@@ -164,7 +164,7 @@ Partial Friend Class uctRosterAPIv2_0
             End If
 
             If tbcRoster.SelectedTab IsNot Nothing OrElse AppSettings.ControlHelpers.CaptureInProgress AndAlso NewLookDayStrip().ItemCount > 0 Then
-                If tbcRoster.SelectedTab.Name = tabHours.Name Then
+                If tbcRoster.SelectedTab IsNot Nothing AndAlso tbcRoster.SelectedTab.Name = tabHours.Name Then
                     RefreshHours()
                 Else
                     If RefillCostSubmitted Then
