@@ -118,9 +118,9 @@ Namespace WelroDex
                 UpdateDailyHours()
             End If
 
-            If _comodFiles.GarviDex.colourCodeButtons Then
-                ' The colour key is the session username joined to the shift code.
-                Dim sDept As String = CStr(Cloud.Session.modSession.Username & cS.ShiftRef.Code)
+            If _comodFiles.GarviDex.colourCodeButtons AndAlso cS.ShiftRef IsNot Nothing Then
+                ' The colour key is the first department of the shift's staff member.
+                Dim sDept As String = RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, CStr(cS.ShiftRef.StaffCode))
 
                 Dim clrButtonText As Color
                 Dim clrButtonFill As Color
