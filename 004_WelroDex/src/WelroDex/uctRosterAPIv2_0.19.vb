@@ -91,15 +91,15 @@ Partial Friend Class uctRosterAPIv2_0
                     mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts.Add(New ObsaTo.Core.Roster.Shift)
                 End If
 
-                If RowIndex = -1 Then
+                If RowIndex = -1 OrElse RowIndex >= mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts.Count Then
                     ' RowIndex is pointed at the new row so later splits in this call join the
                     ' same shift instead of adding more rows.
                     RowIndex = mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts.Count - 1
                 End If
 
-                ' This runs only when split 1 is non-empty, and it replaces the splits already on
-                ' an existing row.
-                If loop_count = 0 Then
+                ' This runs only for the first non-empty split, and it replaces the splits already
+                ' on an existing row.
+                If Not LastSplitCreated Then
                     mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts(RowIndex).Splits.Clear()
                 End If
 
