@@ -55,7 +55,7 @@ Partial Class uctRosterAPIv2_0
                 ' and 24:00. Such days keep the normal date colours, and only whole-day holidays
                 ' turn maroon. With no parts at all, lbPartDay stays False.
                 Dim lbPartDay As Boolean = False
-                Dim llstParts As List(Of clPeriod) = GetDaysParts(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex()), PubHols, LocHols, True, Nothing)
+                Dim llstParts As List(Of clPeriod) = GetDaysParts(RosterHelpers.RosterDate.AddDays(miTopVisibleLine + ControlIndex), PubHols, LocHols, True, Nothing)
 
                 For liPart As Integer = 0 To llstParts.Count - 1
                     If Not llstParts(liPart).Contains(New clTime(0, 0), True) OrElse Not llstParts(liPart).Contains(New clTime(24, 0), True) Then
@@ -389,7 +389,11 @@ Partial Class uctRosterAPIv2_0
                         Next
 
                         mroShift(ControlIndex).HideUnavailableDepts(llstDepts)
-                        mroShift(ControlIndex).HideUnavailableRoles(modRolesDepts.GetAllAllowanceNames(False), mtshCost.Days(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).PHParts)
+                        Dim llstRoles As List(Of String) = modRolesDepts.GetAllAllowanceNames(False)
+                        For liIndex As Integer = 0 To mpayUse.Roles.Count - 1
+                            llstRoles.Add(mpayUse.Roles(liIndex).Name)
+                        Next
+                        mroShift(ControlIndex).HideUnavailableRoles(llstRoles, mtshCost.Days(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).PHParts)
                     Else
                         'hide depts not available for this person
                         mroShift(ControlIndex).HideUnavailableDepts(StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, lsStaffCode))
