@@ -125,8 +125,8 @@ Partial Friend Class uctRosterAPIv2_0
 
             Dim oExistingShift As Object = rs.ShiftRef
             Dim iIndex As Integer = CInt(rs.Tag)
-            ' Look up the staff member's existing shift before the code is assigned to this strip,
-            ' so the search cannot return this strip's own shift.
+            ' Look up the staff member's existing shift before the code is assigned to this strip.
+            ' The search can still return this strip's own shift if it already carries the code.
             Dim iYi As Integer = mRoster.Days(DayDate).IndexOfStaff(StaffCode)
 
             oExistingShift.StaffCode = StaffCode
@@ -134,7 +134,7 @@ Partial Friend Class uctRosterAPIv2_0
             ' The staff member already had another shift that day. Its staff code and splits move
             ' onto this strip's shift, and the old shift is removed so the day keeps one shift per
             ' staff member.
-            If iYi <> -1 Then
+            If iYi <> -1 AndAlso mRoster.Days(DayDate).Shifts(iYi) IsNot rs.ShiftRef Then
                 Dim oMove As Roster.Shift = mRoster.Days(DayDate).Shifts(iYi)
 
                 rs.ShiftRef.StaffCode = oMove.StaffCode
