@@ -23,7 +23,7 @@ Partial Friend Class uctRosterAPIv2_0
             If GarviDex.CentralisedPayrollBureau AndAlso GarviDex.ThisLocationIsPayrollBureau Then
                 'Payroll Bureau should never prepend the login code
             Else
-                Name = Cloud.Session.modSession.Username & .Code
+                Name = RosterRules2.StaffRosterHelpers.GetStaffDisplayName(Cloud.Session.modSession.Username, .Code)
             End If
 
             Dim FirstName As String = ""
