@@ -64,7 +64,7 @@ Partial Friend Class uctRosterAPIv2_0
                         Dim RoleIndex As Integer = -1
 
                         If SplitCopy.Role <> "" Then
-                            If ShiftCopyFrom.StaffCode <> "" Then RoleIndex = GroupPayRate.IndexOfRole(ShiftCopyFrom.Splits(j).Role, App.RosterHelpers.CurrentStaff(App.RosterHelpers.CurrentStaff.IndexOf(ShiftCopyFrom.StaffCode, True)).PayGroup)
+                            If ShiftCopyFrom.StaffCode <> "" AndAlso App.RosterHelpers.CurrentStaff.IndexOf(ShiftCopyFrom.StaffCode, True) <> -1 Then RoleIndex = GroupPayRate.IndexOfRole(ShiftCopyFrom.Splits(j).Role, App.RosterHelpers.CurrentStaff(App.RosterHelpers.CurrentStaff.IndexOf(ShiftCopyFrom.StaffCode, True)).PayGroup)
 
                             If RoleIndex <> -1 Then
                                 If GroupPayRate.Roles(RoleIndex).IsLeave Then
@@ -113,9 +113,8 @@ Partial Friend Class uctRosterAPIv2_0
                 If Forms IsNot Nothing AndAlso Forms.Length > 0 Then ParentF = Forms(Forms.Count - 1)
                 Using New AppSettings.ControlHelpers.WaitingOverlay(ParentF)
                     Dim dEndDate As Date = StartDate.AddDays(If(GarviDex.FortnightlyRoster, 13, 6))
-                    ' The online roster is read over the current roster's own date range, not from
-                    ' StartDate.
-                    Dim CopyFromCloud As New Roster(mRoster.StartDate, mRoster.EndDate)
+                    ' The online roster is read over the period beginning at StartDate.
+                    Dim CopyFromCloud As New Roster(StartDate, dEndDate)
                     Dim bCouldNotRead As Boolean
                     RosterSync2.RosterSyncHelpers.ImportRosterFromSimpleSalon(Cloud.Session.Username, CopyFromCloud, bCouldNotRead, -1, -1)
                     If bCouldNotRead Then
@@ -278,10 +277,9 @@ Partial Friend Class uctRosterAPIv2_0
                         End If
 
                     Else
-                        Dim NewShift As Roster.Shift = Rostering.Calculations.RosterCalculations2.FindOrAddShift(mRoster.Days(ToDate), AddShift.StaffCode)
-                        ' The shift is looked up by staff code first and then blanked, so the
-                        ' copied splits stay but carry no name.
-                        If Not CopyNames Then NewShift.StaffCode = ""
+                        ' Without names the splits go to a new open shift, so the copied splits
+                        ' carry no name and the staff member's own shift is left as it was.
+                        Dim NewShift As Roster.Shift = Rostering.Calculations.RosterCalculations2.FindOrAddShift(mRoster.Days(ToDate), If(CopyNames, AddShift.StaffCode, ""))
 
                         For k As Integer = 0 To AddShift.Splits.Count - 1
                             If Departments.Count = 0 OrElse Departments.Contains(AddShift.Splits(k).Department) Then
