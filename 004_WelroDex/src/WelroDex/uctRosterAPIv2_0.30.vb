@@ -80,6 +80,7 @@ Partial Friend Class uctRosterAPIv2_0
                     ' Departments already in the filter are covered by the main strip, so only the
                     ' others get their own strip here.
                     If Not msNewDepartmentFilter.Contains(sortedDeptsList(iDept)) Then
+                        ss = Nothing
                         For Each ctl As Control In pnlStaffCount.Controls
                             ' Department strips are found by a name made of a fixed prefix plus
                             ' the department name.
@@ -155,7 +156,7 @@ Partial Friend Class uctRosterAPIv2_0
         _totalHoursLabel.Parent = pnlStaffCount
         _totalHoursLabel.AutoSize = True
         _totalHoursLabel.Text = StringTable.StringTable.GetMessageText(1005310) & shiftCount
-        _totalHoursLabel.Font = New Font(_totalHoursLabel.Font, FontStyle.Bold)
+        If Not _totalHoursLabel.Font.Bold Then _totalHoursLabel.Font = New Font(_totalHoursLabel.Font, FontStyle.Bold)
         _totalHoursLabel.Size = New Size(_totalHoursLabel.Width, 20)
         ' The label's right edge sits 20 pixels inside the panel. The anchor keeps that gap when
         ' the panel is resized.
