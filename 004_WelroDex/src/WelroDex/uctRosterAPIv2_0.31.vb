@@ -153,7 +153,7 @@ Partial Friend Class uctRosterAPIv2_0
 
         frmToAskForQuantity.ShowDialog(Me)
 
-        If frmToAskForQuantity.IsDirty Then Exit Sub
+        If frmToAskForQuantity.IsDirty Then frmToAskForQuantity.Dispose() : Exit Sub
 
         Dim iStaff As Integer
         Dim dtTargetDay As DateTime
@@ -197,6 +197,8 @@ Partial Friend Class uctRosterAPIv2_0
                 roShift = Nothing
             End If
         Next
+
+        frmToAskForQuantity.Dispose()
 
         UpdateAlertButton()
 
