@@ -342,6 +342,7 @@ Public Class frmStoreRoles
                 myRet.Inactive = CBool(grdRoles(3, iCount).Value)
 
                 myRet.JobCode = CStr(grdRoles(1, iCount).Value)
+                myRet.ParallelJobCode = CStr(grdRoles(2, iCount).Value)
 
                 ' Always cleared on save, whatever it held before.
                 myRet.NoFlowToEndOfDay = False
@@ -392,7 +393,7 @@ Public Class frmStoreRoles
 
         If myFrm.Cancelled = False Then
             ' New roles are added as active.
-            grdRoles.usrRows.Add(Nothing, New Object() {myFrm.RoleName, myFrm.MYOBJob, False})
+            grdRoles.usrRows.Add(Nothing, New Object() {myFrm.RoleName, myFrm.MYOBJob, myFrm.ParallelMYOBJob, False})
             mblnEditted = True
         End If
 
