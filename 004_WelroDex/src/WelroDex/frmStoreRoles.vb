@@ -371,8 +371,8 @@ Public Class frmStoreRoles
         Close()
     End Sub
     Private Sub frmStoreRoles_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Prompts only when something has changed; Yes runs SaveRoles before the form closes.
-        If mblnEditted AndAlso MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Are you sure you want to cancel?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Nothing) = DialogResult.Yes Then
+        ' Prompts only when something has changed; No runs SaveRoles before the form closes.
+        If mblnEditted AndAlso MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Are you sure you want to cancel?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Nothing) = DialogResult.No Then
             SaveRoles()
         End If
     End Sub
