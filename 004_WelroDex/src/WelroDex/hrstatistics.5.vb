@@ -188,11 +188,13 @@ Partial Public Class hrstatistics
                     band = bands.Count - 1
                 Else
                     birthdate = CDate(.Rows(row)(StringResources2.StringTable.GetMessageText(513696)))
-                    ' Age is the calendar-year difference up to the period's end date, floored to
+                    ' Age is the completed years up to the period's end date, floored to
                     ' a 5-year step and shifted so that index 0 is the band starting at 15. For
                     ' example, age 37 gives 7 - 3 = 4, which is the band starting at 35; age 12
                     ' gives -1.
-                    band = CInt(Int(CInt(Int(CInt(DateDiff(DateInterval.Year, birthdate, toDate)) / 5) * 5) / 5) - 3)
+                    Dim ageYears As Integer = CInt(DateDiff(DateInterval.Year, birthdate, toDate))
+                    If birthdate.AddYears(ageYears).Date > toDate.Date Then ageYears -= 1
+                    band = CInt(Int(CInt(Int(ageYears / 5) * 5) / 5) - 3)
                     ' Ages below 15 are counted in the first band.
                     If band < 0 Then
                         band = 0
