@@ -11,6 +11,9 @@ Partial Public Class frmLorvoNoConfig
         Using overlay As New AppSettings.ControlHelpers.WaitingOverlay(Me)
             mSilkConfig.LoadRoleMappingsList()
 
+            For i As Integer = fpRosterTypes.Controls.Count - 1 To 0 Step -1
+                fpRosterTypes.Controls(i).Dispose()
+            Next
             fpRosterTypes.Controls.Clear()
 
             For Each r In mSilkConfig.RosterRoleMappings.Items.Values
@@ -132,6 +135,9 @@ Partial Public Class frmLorvoNoConfig
             mSilkConfig.RosterRoleMappings = New clSimpleSalonRosterRoleMappings()
 
             mSilkConfig.LoadRoleMappingsList()
+            For i As Integer = fpRosterTypes.Controls.Count - 1 To 0 Step -1
+                fpRosterTypes.Controls(i).Dispose()
+            Next
             fpRosterTypes.Controls.Clear()
 
             For Each r In mSilkConfig.RosterRoleMappings.Items.Values
