@@ -231,6 +231,7 @@ Public Class frmStaffNonPayroll_API
         If Not f.retCancelled Then
             UpdateStaffListView(f.retFirstName, f.retSurname)
         End If
+        f.Dispose()
 
         ' Controls are re-enabled whether or not the dialog was cancelled.
         _comodLockForm.ForceReEnableControls(Nothing)
@@ -302,6 +303,7 @@ Public Class frmStaffNonPayroll_API
                             bCancelled = fnew.retCancelled
                             sFirstName = fnew.retFirstName
                             sSurname = fnew.retSurname
+                            fnew.Dispose()
                         End Using
                     Else
                         f = New frmStaffEdit_API(clStaff, clStaff2, Nothing, Nothing, mL2StaffList, sDetail, sDetail2, True, Me, sID, sID, True, False, clPayDetails)
@@ -309,6 +311,7 @@ Public Class frmStaffNonPayroll_API
                         bCancelled = f.retCancelled
                         sFirstName = f.retFirstName
                         sSurname = f.retSurname
+                        f.Dispose()
                     End If
 
                     ' read the entire list anew rather than updating the row here
