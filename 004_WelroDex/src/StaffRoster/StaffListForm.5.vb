@@ -63,6 +63,7 @@ Partial Class StaffListForm
                 Call _comodSerialise.ReadStaffAPI2_0(Me, tmpUsername, tmpUsername, ActiveStaff, AllStaff, False)
                 PopulateStaffList(frmSEb.retFirstName, frmSEb.retSurname, False)
             End If
+            frmSEb.Dispose()
 
             ' Controls are re-enabled whether or not the dialog was cancelled.
             Call _comodLockForm.ForceReEnableControls(Nothing)
@@ -104,6 +105,7 @@ Partial Class StaffListForm
                     Call _comodSerialise.ReadStaffAPI2_0(Me, tmpDatabase, tmpstore, ActiveStaff, AllStaff, False)
                     PopulateStaffList(frmSEn.retFirstName, frmSEn.retSurname, cbOnboard.SelectedIndex > 0)
                 End If
+                frmSEn.Dispose()
             Else
                 frmSEb = New frmStaffEdit_API(newstaff, newstaffItem, New StaffDetailListItem, New StaffDetailListItem, AllStaff, ccode, cstore, False, Me, tmpDatabase, tmpstore, False, _comodFiles.GarviDex.Flare.APIKey <> "" AndAlso _comodFiles.SiteSettings.StaffOnboardingEnabled, casualtq)
 
@@ -112,6 +114,7 @@ Partial Class StaffListForm
                     Call _comodSerialise.ReadStaffAPI2_0(Me, tmpDatabase, tmpstore, ActiveStaff, AllStaff, False)
                     PopulateStaffList(frmSEb.retFirstName, frmSEb.retSurname, cbOnboard.SelectedIndex > 0)
                 End If
+                frmSEb.Dispose()
             End If
 
             ' Pay groups are read again after the dialog closes, cancelled or not.

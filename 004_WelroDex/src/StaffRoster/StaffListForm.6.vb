@@ -49,11 +49,13 @@ Partial Friend Class StaffListForm
                         Dim lfrmEdit As New frmNewLookStaffEdit_API(lclsEmpOrig, lclsEmp, lclsDetailOrig, lclsDetail, AllStaff, sStaffPassword, sEmpPicture, True, Me, lsStoreKey, lsUsername, False, False, lclsPayDetails) With {.StartPosition = FormStartPosition.CenterParent}
                         lfrmEdit.ShowDialog(Me)
                         bCancelled = lfrmEdit.retCancelled
+                        lfrmEdit.Dispose()
                     End Using
                 Else
                     Dim lfrmEdit As New frmStaffEdit_API(lclsEmpOrig, lclsEmp, New StaffDetailListItem, New StaffDetailListItem, AllStaff, sStaffPassword, sEmpPicture, True, Me, lsStoreKey, lsUsername, False, False, lclsPayDetails)
                     lfrmEdit.ShowDialog(Me)
                     bCancelled = lfrmEdit.retCancelled
+                    lfrmEdit.Dispose()
                 End If
 
                 If Not bCancelled Then
