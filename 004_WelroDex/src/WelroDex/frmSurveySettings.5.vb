@@ -90,7 +90,7 @@ Partial Public Class frmSurveySettings
         ' The name box is cleared before the -2 check, so it stays empty even when the copy stops
         ' there.
         CType(GetSurveyNameTextBox(Me), TextBox).Text = ""
-        If ParseDouble(surveyId) = -2 Then Exit Sub
+        If surveyId = "-2" Then Exit Sub
 
         ' The copy is made from the survey currently loaded on the form.
         newSurvey = _comodMain.Clone(Of Surveys.Survey)(_currentSurvey)

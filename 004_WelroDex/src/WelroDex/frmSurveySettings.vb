@@ -86,10 +86,6 @@ Partial Public Class frmSurveySettings
     Public ListOfSurveyQuestionControls As SortedList(Of Integer, ucSurveyQuestionEntry)
     Public Event GridLoaded As GridLoadedEventHandler
 
-    Friend Shared Function ParseDouble(ByVal text As Object) As Double
-        Return Global.CompilerShims.RosterHelpers.ParseDouble(text)
-    End Function
-
     Friend Shared Function GetSendEmailCheckBox(ByVal target As Object) As Object
         Return DirectCast(target, frmSurveySettings).SendEmailCheck
     End Function
