@@ -78,6 +78,7 @@ Partial Public Class frmViewTimesheet
         If Not _hasChanges Then
             RemoveHandler frmPrint.PrintRequested, AddressOf _comodMain.RosterPrintDepartments
         End If
+        frmPrint.Dispose()
     End Sub
 
     Private Sub BuildConsolidatedReport()
@@ -124,6 +125,7 @@ Partial Public Class frmViewTimesheet
         If Not _hasChanges Then
             RemoveHandler frmPrint.PrintRequested, AddressOf _comodMain.RosterPrintDepartments
         End If
+        frmPrint.Dispose()
     End Sub
 
     Private Sub ShowStaffReport(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -155,6 +157,7 @@ Partial Public Class frmViewTimesheet
 
         frmPrint = New DepartmentPrinting.PrintOptionsForm("", "", sPeriod, printData, customerMark, True, False, "", Nothing, Nothing, False, "", False, False, False, Nothing, "", False)
         frmPrint.ShowDialog(Me.ParentForm)
+        frmPrint.Dispose()
     End Sub
 
     ''' <summary>
@@ -239,6 +242,7 @@ Partial Public Class frmViewTimesheet
         ' The seventh argument is True only when some section has more than 35 columns.
         frmPrint = New DepartmentPrinting.PrintOptionsForm("", "", sPeriod, printData, customerMark, True, (printData.MaxColumnsInASection() > 35), "", headerData, Nothing, False, "", False, False, False, summaryData, "", False)
         frmPrint.ShowDialog(Me.ParentForm)
+        frmPrint.Dispose()
     End Sub
 
     Private Sub CheckAllItems(ByVal sender As Object, ByVal e As System.EventArgs)
