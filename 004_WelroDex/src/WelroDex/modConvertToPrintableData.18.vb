@@ -190,7 +190,7 @@ Namespace WelroDex
 
                         ' Repeats the note tests from above, so the note row goes into the heading
                         ' only under the same note conditions.
-                        If PrintDailyNotes Then
+                        If GlobalSettings.Roster.AllowDailyNote AndAlso PrintDailyNotes Then
                             If DepartmentNotes Then
                                 If IncludeDepartments.Count > 0 AndAlso Roster.Days(theDay)(IncludeDepartments).Trim <> "" Then
                                     section.HeadingRows.Add(RosterNotesRow)
