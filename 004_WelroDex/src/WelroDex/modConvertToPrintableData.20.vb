@@ -101,7 +101,7 @@ Partial Public Module modConvertToPrintableData
                                15, 15)
                 Else
                     Section = RTF.Sections.Add(strCustomHeading &
-                                               "CLASSIFICATION ROSTER - " & WeekHeading & ", FOR DEPARTMENT \34" &
+                                               "CLASSIFICATION ROSTER - " & WeekHeading & ", FOR DEPARTMENT """ &
                                                If(DeptNote = "", "", vbNewLine & DeptNote),
                                                15, 15)
                 End If
@@ -116,7 +116,7 @@ Partial Public Module modConvertToPrintableData
                                15, 15)
                 Else
                     Section = RTF.Sections.Add(strCustomHeading &
-                                               "CLASSIFICATION ROSTER - " & WeekHeading & ", FOR DEPARTMENT \34" &
+                                               "CLASSIFICATION ROSTER - " & WeekHeading & ", FOR DEPARTMENT """ &
                                                If(DeptNote = "", "", vbNewLine & DeptNote),
                                                15, 15)
                 End If
@@ -227,8 +227,10 @@ Partial Public Module modConvertToPrintableData
         sub_header.Cells.AddText("Staff Code", modPrint.enumTextAlignment.MiddleLeft, clPrintData.enumBorders.ALL, clPrintData.enumBorders.LEFT Or clPrintData.enumBorders.BOTTOM, False, Nothing)
 
         Dim IsHoliday(6) As Boolean
+        Dim VisibleDays As New List(Of Integer)
         For i As Integer = 0 To 6
             If Not bHideEmptyDays OrElse AnyRowHasSplitsOnDay(roster2.Rows, i) Then
+                VisibleDays.Add(i)
                 HeadingRow.Cells.AddText(
                     GetWeekdayNameFromIndex(i, GarviDex.StartingWeekDayIndex, False),
                     modPrint.enumTextAlignment.NotSet,
@@ -267,12 +269,12 @@ Partial Public Module modConvertToPrintableData
 
         'Add red background if on a holiday
         For i As Integer = 1 To HeadingRow.Cells.Count - 1
-            If IsHoliday(i - 1) Then
+            If IsHoliday(VisibleDays(i - 1)) Then
                 HeadingRow.Cells(i).Body.SetColours(System.Drawing.Color.Maroon, System.Drawing.Color.White)
             End If
         Next
         For i As Integer = 1 To sub_header.Cells.Count - 1
-            If IsHoliday(i - 1) Then
+            If IsHoliday(VisibleDays(i - 1)) Then
                 sub_header.Cells(i).Body.SetColours(System.Drawing.Color.Maroon, System.Drawing.Color.White)
             End If
         Next
@@ -423,9 +425,9 @@ Partial Public Module modConvertToPrintableData
 
         Section.ApplyColumnStyle(0, modPrint.enumTextAlignment.MiddleLeft, 14, FontStyle.Bold, clPrintData.enumBorders.ALL)
 
-        ' The middle columns stop one before the last index. The last column gets its
-        ' right-aligned style only when total hours are printed.
-        For i As Integer = 1 To Section(False) - 2
+        ' When total hours are printed, the middle columns stop one before the last index and
+        ' the last column gets its right-aligned style.
+        For i As Integer = 1 To Section(False) - If(LocOpts.Roster.PrintTotalHours, 2, 1)
             Section.ApplyColumnStyle(i, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular, clPrintData.enumBorders.LEFT)
         Next
 
