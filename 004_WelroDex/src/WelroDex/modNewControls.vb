@@ -19,7 +19,7 @@ Public Module modNewControls
         Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter), DrawPen As New Pen(colour), DrawBrush As New SolidBrush(colour)
             graphics.SmoothingMode = SmoothingMode.None   ' this will ensure we get a single pixel width path
             graphics.DrawPath(DrawPen, DrawPath)
-            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Top + 2, 2, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Top + 2, 1, 1)
             ' ClientRectangle always starts at 0,0, so Width - 3 is two pixels in from the right
             ' edge.
             graphics.FillRectangle(DrawBrush, DrawArea.Width - 3, DrawArea.Top + 2, 1, 1)
@@ -68,9 +68,9 @@ Public Module modNewControls
             graphics.SmoothingMode = SmoothingMode.None   ' this will ensure we get a single pixel width path
             graphics.DrawPath(DrawPen, DrawPath)
             graphics.FillRectangle(DrawBrush, DrawArea.Left + OffsetLeft + 2, DrawArea.Top + OffsetTop + 2, 1, 1)
-            graphics.FillRectangle(DrawBrush, DrawArea.Width + OffsetWidth - 3, DrawArea.Top + OffsetTop + 2, 1, 1)
-            graphics.FillRectangle(DrawBrush, DrawArea.Width + OffsetWidth - 3, DrawArea.Height + OffsetHeight - 3, 1, 1)
-            graphics.FillRectangle(DrawBrush, DrawArea.Left + OffsetLeft + 2, DrawArea.Height + OffsetHeight - 3, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + OffsetLeft + DrawArea.Width + OffsetWidth - 3, DrawArea.Top + OffsetTop + 2, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + OffsetLeft + DrawArea.Width + OffsetWidth - 3, DrawArea.Top + OffsetTop + DrawArea.Height + OffsetHeight - 3, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + OffsetLeft + 2, DrawArea.Top + OffsetTop + DrawArea.Height + OffsetHeight - 3, 1, 1)
         End Using
     End Sub
 
@@ -89,8 +89,12 @@ Public Module modNewControls
             DrawPath.Widen(Pens.Black)
             ' The widened stroke plus the fill shape makes the region also cover the pixels the
             ' outline is drawn on, so clipping does not cut off the right and bottom border.
-            DrawPath.AddPath(RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter), True)
+            Using FillPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter)
+                DrawPath.AddPath(FillPath, True)
+            End Using
+            Dim OldRegion As Region = control.Region
             control.Region = New Region(DrawPath)
+            If OldRegion IsNot Nothing Then OldRegion.Dispose()
         End Using
     End Sub
 
@@ -221,8 +225,9 @@ Public Module modNewControls
 
         Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
             ' Alpha 0 makes this fill fully see-through.
-            Dim myBrush As New SolidBrush(Color.FromArgb(0, Me.BackColor))
-            e.Graphics.FillRectangle(myBrush, Me.ClientRectangle)
+            Using myBrush As New SolidBrush(Color.FromArgb(0, Me.BackColor))
+                e.Graphics.FillRectangle(myBrush, Me.ClientRectangle)
+            End Using
             MyBase.OnPaint(e)
         End Sub
     End Class
