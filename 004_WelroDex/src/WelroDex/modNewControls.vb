@@ -30,13 +30,13 @@ Public Module modNewControls
 
     Public Sub DrawRoundedBottomRectangle(ByVal control As System.Windows.Forms.Control, ByVal graphics As Graphics, ByVal colour As Color, Optional ByVal CornerDiameter As Integer = 16)
         Dim DrawArea As Rectangle = control.ClientRectangle
-        Using DrawPath As GraphicsPath = RoundedBottomRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter)
+        Using DrawPath As GraphicsPath = RoundedBottomRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter), DrawPen As New Pen(colour), DrawBrush As New SolidBrush(colour)
             graphics.SmoothingMode = SmoothingMode.None   ' this will ensure we get a single pixel width path
-            graphics.DrawPath(New Pen(colour), DrawPath)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Left + 2, DrawArea.Top + 2, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Width - 3, DrawArea.Top + 2, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Width - 3, DrawArea.Height - 3, 1, 1)
-            graphics.FillRectangle(New SolidBrush(colour), DrawArea.Left + 2, DrawArea.Height - 3, 1, 1)
+            graphics.DrawPath(DrawPen, DrawPath)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Top + 2, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Width - 3, DrawArea.Top + 2, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Width - 3, DrawArea.Height - 3, 1, 1)
+            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Height - 3, 1, 1)
         End Using
     End Sub
 
