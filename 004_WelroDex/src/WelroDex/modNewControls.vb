@@ -102,8 +102,12 @@ Public Module modNewControls
         Dim DrawArea As Rectangle = control.ClientRectangle
         Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left + OffsetLeft, DrawArea.Top + OffsetTop, DrawArea.Width + OffsetWidth - 1, DrawArea.Height + OffsetHeight - 1), CornerDiameter)
             DrawPath.Widen(Pens.Black)
-            DrawPath.AddPath(RoundedRectangle(New Rectangle(DrawArea.Left + OffsetLeft, DrawArea.Top + OffsetTop, DrawArea.Width + OffsetWidth - 1, DrawArea.Height + OffsetHeight - 1), CornerDiameter), True)
+            Using FillPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left + OffsetLeft, DrawArea.Top + OffsetTop, DrawArea.Width + OffsetWidth - 1, DrawArea.Height + OffsetHeight - 1), CornerDiameter)
+                DrawPath.AddPath(FillPath, True)
+            End Using
+            Dim OldRegion As Region = control.Region
             control.Region = New Region(DrawPath)
+            If OldRegion IsNot Nothing Then OldRegion.Dispose()
         End Using
     End Sub
 
