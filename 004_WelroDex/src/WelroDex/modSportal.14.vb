@@ -108,8 +108,8 @@ Partial Public Module modSportal
         ' a minute.
         myCall = myCall & "&acentcodenoumspsn=" & Now.ToString("ddMMyyHHmm")
 
-        ' Only a String or Byte() reply ends the loop. Byte replies are decoded as UTF-8, so
-        ' ReturnedValue leaves the loop as a String.
+        ' A String or Byte() reply ends the loop; any other reply ends the send. Byte replies are
+        ' decoded as UTF-8, so ReturnedValue leaves the loop as a String.
         Do
             ReturnedValue = MyAPI.RunAPIQuery(myCall)
 
@@ -123,7 +123,7 @@ Partial Public Module modSportal
                 Exit Do
 
             Case Else
-                Stop
+                Return
 
         End Select
         Loop
@@ -152,9 +152,8 @@ Partial Public Module modSportal
         If Recents.Count > 0 Then
             For Each R In Recents
                 Dim MSCode As String = "MS" & R.Trim
-                ' The subject uses the same layout as portal calls: URL-encoded text, Chr(254),
-                ' then the Cgi call type name.
-                Dim CallID = modSportalAPI_44.URLEncode("BridaTo Cloud Roster - Site " & MSCode) & Chr(254) & clsSportalAPI_Base.eApiCallType.Cgi.ToString
+                ' The subject is plain text naming the site.
+                Dim CallID = "BridaTo Cloud Roster - Site " & MSCode
                 Send_EmailsAndAttachments(AuditEmailTo, "noreply@rostermail.example", CallID, comment, New List(Of String), "", "")
             Next
             Return
