@@ -45,13 +45,13 @@ Partial Public Module modSportal
         Splits.Sort(Function(c1 As clRoster.clSplit, c2 As clRoster.clSplit) c1.Span.StartTime.ToString.CompareTo(c2.Span.StartTime.ToString))
         For IXSplit = 0 To Splits.Count - 2
             Do
+                ' The For limit is read once, before any removals, so this guard stops the loop
+                ' once the list has shrunk and no next split is left.
+                If IXSplit + 1 > Splits.Count - 1 Then Exit For
                 Dim CurrentSplit As clRoster.clSplit = Splits(IXSplit)
                 ' A zero-length split is skipped rather than compared; the cleanup after the merge
                 ' removes it.
                 If CurrentSplit.Span.StartTime = CurrentSplit.Span.EndTime Then Exit Do ' zero length split, check the next one.
-                ' The For limit is read once, before any removals, so this guard stops the loop
-                ' once the list has shrunk and no next split is left.
-                If IXSplit + 1 > Splits.Count - 1 Then Exit For
                 Dim NextSplit As clRoster.clSplit = Splits(IXSplit + 1)
                 Dim CurrentStart As Integer = CurrentSplit.Span.StartTime.MinutesSinceMidnight
                 Dim CurrentEnd As Integer = CurrentSplit.Span.EndTime.MinutesSinceMidnight
@@ -154,13 +154,13 @@ Partial Public Module modSportal
         Dim RosterChanges As SortedList(Of String, String) = New SortedList(Of String, String)
         ConvertToclStaffForPrinting(StaffAPI)
         If IsDeleted Then
-            Dim DateCounter As Date = mRosterAPIv2_0.StartDate
+            Dim DateCounter As Date
             ' Even when deleting, the date range comes from the updated roster, not the original.
             RosterstartDate = mRosterAPIv2_0.StartDate
             RosterEndDate = mRosterAPIv2_0.EndDate
             Dim IsOrigFinalised As Boolean = mRosterAPIOrigv2_0.Finalised ' populate original roster's finalised flag so roster.property readers can be used.
             For DateCounter2 = 0 To mRosterAPIOrigv2_0.Days.Count - 1
-                DateCounter = DateCounter.AddDays(DateCounter2)
+                DateCounter = mRosterAPIv2_0.StartDate.AddDays(DateCounter2)
                 If mRosterAPIOrigv2_0.Days.Items.ContainsKey(DateCounter) AndAlso mRosterAPIOrigv2_0.Days(DateCounter).Published Then
                     ' The published and changed flags are only ever set to True here, so the
                     ' caller must pass them in as False.
@@ -172,19 +172,18 @@ Partial Public Module modSportal
         If Not IsDeleted Then
             Dim IsOrigRosterFinalised As Boolean = mRosterAPIOrigv2_0.Finalised ' populate original roster's finalised flag so roster.property readers can be used.
             Dim IsNewRosterFinalised As Boolean = mRosterAPIv2_0.Finalised ' populate new roster's finalised flag so roster.property readers can be used.
-            Dim DateCounter As Date = mRosterAPIv2_0.StartDate
+            Dim DateCounter As Date
             RosterstartDate = mRosterAPIv2_0.StartDate
             RosterEndDate = mRosterAPIv2_0.EndDate
             For DateCounter2 = 0 To mRosterAPIv2_0.Days.Count - 1
-                DateCounter = DateCounter.AddDays(DateCounter2)
+                DateCounter = mRosterAPIv2_0.StartDate.AddDays(DateCounter2)
                 If mRosterAPIv2_0.Days.Items.ContainsKey(DateCounter) AndAlso mRosterAPIv2_0.Days(DateCounter).Published Then
                     IsPublished = True
                     Exit For
                 End If
             Next
-            DateCounter = mRosterAPIOrigv2_0.StartDate
             For DateCounter2 = 0 To mRosterAPIOrigv2_0.Days.Count - 1
-                DateCounter = DateCounter.AddDays(DateCounter2)
+                DateCounter = mRosterAPIOrigv2_0.StartDate.AddDays(DateCounter2)
                 If mRosterAPIOrigv2_0.Days.Items.ContainsKey(DateCounter) AndAlso mRosterAPIOrigv2_0.Days(DateCounter).Published Then
                     WasPublished = True
                     Exit For
