@@ -320,8 +320,8 @@ Public Class ucTopPanel2
 
     Private Sub lblcaption_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblcaption.FontChanged
         Me.Height = TotalSizes()
-        Me.SendToBack()
         Me.BringToFront()
+        Me.SendToBack()
     End Sub
 
     Private Sub lblcaption_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblcaption.TextChanged
