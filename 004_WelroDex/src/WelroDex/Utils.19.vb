@@ -157,7 +157,7 @@ Partial Public Class Utils
                 ' Numbers are tested before dates, so a value that passes both tests is compared
                 ' as a number. If only one side is numeric or a date, both are compared as text.
                 If IsNumeric(string_x) And IsNumeric(string_y) Then
-                    result = Val(string_x).CompareTo(Val(string_y))
+                    result = CDbl(string_x).CompareTo(CDbl(string_y))
                 Else
                     If IsDate(string_x) And IsDate(string_y) Then
                         ' Uses the current culture, the same one IsDate checked against.
@@ -174,7 +174,7 @@ Partial Public Class Utils
             Else
                 If IsNumeric(string_x) And IsNumeric(string_y) Then
                     ' Descending order swaps the operands rather than negating the result.
-                    result = Val(string_y).CompareTo(Val(string_x))
+                    result = CDbl(string_y).CompareTo(CDbl(string_x))
                 Else
                     If IsDate(string_x) And IsDate(string_y) Then
                         Dim d1 As DateTime = DateTime.Parse(string_y)
