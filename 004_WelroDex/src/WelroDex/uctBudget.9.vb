@@ -100,6 +100,8 @@ Partial Public Class uctBudget
             strTotal = ""
         End If
 
+        strTotal = WageOfTotal(strTotal)
+
         ' The alert shows only when the maximum is positive and below the weekly total. For
         ' example, a maximum of 500 against $620 shows it, and 700 hides it. Zero or less never
         ' shows it.
