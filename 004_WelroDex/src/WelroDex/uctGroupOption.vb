@@ -13,7 +13,7 @@ Public Class uctGroupOption
     Private mbHideContainer As Boolean
     Private mbIgnoreEvents As Boolean
     Protected mbInitialised As Boolean
-    Protected miDisabledControls As List(Of System.IntPtr)
+    Protected miDisabledControls As New List(Of System.IntPtr)
 #End Region
 
     ''' <summary>
