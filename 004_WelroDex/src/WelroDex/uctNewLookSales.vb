@@ -173,7 +173,7 @@ Public Class uctNewLookSales
 
         If Not GlobalSettings.Roster.MultiDepts Then
             ' Previously selected item
-            If LocOpts.Roster.LastSelectedDepartments.Count > 0 Then
+            If LocOpts.Roster.LastSelectedDepartments.Count = 1 Then
                 cboDepartments.SelectedItem = LocOpts.Roster.LastSelectedDepartments(0)
             Else
                 cboDepartments.SelectedIndex = 0
