@@ -44,7 +44,7 @@ Partial Friend Class uctPaysNewLook
         End If
 
         If Not _comodFiles.GlobalSettings.Roster.MultiDepts Then
-            If _comodFiles.LocOpts.Roster.LastSelectedDepartments.Count > 0 Then
+            If _comodFiles.LocOpts.Roster.LastSelectedDepartments.Count = 1 Then
                 'select last selected department
                 cboDepartments.SelectedItem = _comodFiles.LocOpts.Roster.LastSelectedDepartments(0)
             Else
