@@ -51,7 +51,7 @@ Namespace RosterForms2
             End If
 
             If _comodFiles.GlobalSettings.Roster.MultiDepts = False Then
-                If _comodFiles.LocOpts.Roster.LastSelectedDepartments.Count > 0 Then
+                If _comodFiles.LocOpts.Roster.LastSelectedDepartments.Count = 1 Then
                     cboDepartments.SelectedItem = _comodFiles.LocOpts.Roster.LastSelectedDepartments(0)
                 Else
                     cboDepartments.SelectedIndex = 0
