@@ -149,6 +149,7 @@ Partial Friend Class uctRosterAPIv2_0
         For Each oControl As Object In GetShiftControlParent().Controls
             If TypeOf oControl Is TimeStrip Then
                 GetShiftControlParent().Controls.Remove(DirectCast(oControl, Control))
+                DirectCast(oControl, Control).Dispose()
                 Exit For
             End If
         Next
