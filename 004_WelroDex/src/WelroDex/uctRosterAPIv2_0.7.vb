@@ -43,7 +43,7 @@ Namespace WelroDex
                 pnlStaffCount.SetBounds(0, 0, Parent.Width, STAFF_STRIP_HEIGHT)
             Else
                 pnlStaffCount.BackColor = Color.Moccasin
-                pnlStaffCount.SetBounds(Parent.Left + 10, Parent.Top + 10, Parent.Width - 20, STAFF_STRIP_HEIGHT)
+                pnlStaffCount.SetBounds(10, 10, Parent.Width - 20, STAFF_STRIP_HEIGHT)
             End If
             pnlStaffCount.Parent = Parent
             pnlStaffCount.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
