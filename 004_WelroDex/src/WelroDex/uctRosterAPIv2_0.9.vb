@@ -156,7 +156,7 @@ Partial Friend Class uctRosterAPIv2_0
             If tbcRoster.SelectedTab Is Nothing AndAlso Not (AppSettings.ControlHelpers.CaptureInProgress AndAlso NewLookDayStrip().ItemCount > 0) Then
                 Exit Sub
             End If
-            If tbcRoster.SelectedTab.Name = tabHours.Name Then
+            If tbcRoster.SelectedTab IsNot Nothing AndAlso tbcRoster.SelectedTab.Name = tabHours.Name Then
                 Exit Sub
             End If
 
