@@ -37,7 +37,7 @@ Namespace WelroDex
 
                 ' On the hours tab no split checks or costs run, and sCode stays empty for the
                 ' neighbour updates below.
-                If tbcRoster.SelectedTab.Name <> tabHours.Name Then
+                If tbcRoster.SelectedTab Is Nothing OrElse tbcRoster.SelectedTab.Name <> tabHours.Name Then
                     sCode = GetStaffCodeForRosterByEmployee()
                     CheckEmployeeSplit(cS, iDay, sCode, iControlIndex)
                     UpdateShiftCost(iControlIndex, True)
