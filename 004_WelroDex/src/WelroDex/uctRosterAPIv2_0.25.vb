@@ -58,7 +58,9 @@ Partial Class uctRosterAPIv2_0
 
                 If bolNext Then
 
-                    Dim tDestinationShift As Roster.Shift = RosterCalculations2.FindOrAddShift(mRoster.Days(dtCopyTo), mRoster.Days(dtCopyFrom).Shifts(j).StaffCode)
+                    ' Without names the splits go to a new open shift, so the staff member's own
+                    ' shift keeps its name.
+                    Dim tDestinationShift As Roster.Shift = RosterCalculations2.FindOrAddShift(mRoster.Days(dtCopyTo), If(CopyNames, mRoster.Days(dtCopyFrom).Shifts(j).StaffCode, ""))
 
                     For x As Integer = 0 To .Splits.Count - 1
 
@@ -96,12 +98,6 @@ Partial Class uctRosterAPIv2_0
                         End If
 
                     Next
-
-                    ' The name is cleared only after FindOrAddShift has matched on the source
-                    ' staff code. A cleared shift also skips the overlap trimming below.
-                    If Not CopyNames Then
-                        tDestinationShift.StaffCode = ""
-                    End If
 
                     With mRoster.Days(dtCopyFrom).Shifts(j)
                         For i As Integer = 0 To .Splits.Count - 1
