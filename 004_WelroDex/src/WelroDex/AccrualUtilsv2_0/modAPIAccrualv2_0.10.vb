@@ -62,7 +62,7 @@ Partial Public Module modAPIAccrualv2_0
 
                         If IsWorkedBasis AndAlso Acc.MaxMins > 0 Then
                             If Not (AANH <= Acc.MaxMins) Then
-                                AANHItem.Minutes = AANH - Acc.MaxMins
+                                AANHItem.Minutes = AANHItem.Minutes - (AANH - Acc.MaxMins)
                             End If
                         End If
                         AddAdjustment(AdjList, ParseLong(GetStaffCode(sli)), Acc.Name, False, AANHItem.Minutes, AANHItem.EffectiveDate.Date, AANHItem.Comment, True, EndDate.Date, IsWorkedBasis, IsFixedWeeksBasis)
