@@ -617,6 +617,7 @@ jmp:		Return StaffFullName
 			Dim AvailEntry As clAvailability.Entry
 			Dim AvailDay As clAvailability.clDay
 			Dim AvailType As modEnums.enmAvailTypes
+			Dim InputStaffCode As String = StaffCode
 
 			AvailAlert = ""
 
@@ -626,6 +627,7 @@ jmp:		Return StaffFullName
 
 					For SiteIndex As Integer = 0 To App.RosterHelpers.RosterEntries.Count - 1
 
+						StaffCode = InputStaffCode
 						' Unless both the centralised bureau and multi-store assignment are on,
 						' the staff member is looked up at each site by external payroll code.
 						If _comodFiles.GarviDex.CentralisedPayrollBureau = False OrElse _comodFiles.GarviDex.AllowAssigningStaffToMultipleStores = False Then
