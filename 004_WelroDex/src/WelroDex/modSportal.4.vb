@@ -183,10 +183,8 @@ Partial Public Module modSportal
         Dim Result As Integer
 
         Dim FltData As DataTable = Nothing
-        Dim RequestNo As String
         Dim SqlT As String
 
-        RequestNo = "0"
         SqlT = "Select count(*) as CountThem from Roster_Leave_Request left join Roster_Leave_Request_Details as Hdr on " &
             "Hdr.Request_Id = Roster_Leave_Request.Request_Id " &
             "Where " &
@@ -194,7 +192,7 @@ Partial Public Module modSportal
             "lower(request_source) = 'headofficeentry' and " &
             "Roster_Leave_Request.request_type = 'NOT AVAILABLE REQUEST' and " &
             "(Roster_Leave_Request.request_status = 'Pending') and " &
-            "Hdr.line_no = 1" & "" & RequestNo
+            "Hdr.line_no = 1"
 
         FltData = Get_SportalTable(SqlT)
 
