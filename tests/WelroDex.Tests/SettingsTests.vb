@@ -75,6 +75,22 @@ Public Class SettingsTests
         Assert.Equal("", MappingUtilsv2_0.modAPIMappingsv2_0.GetDBAccrualMapping(map, tabs, "HOLIDAY", "South", Cafe, ""))
     End Sub
 
+    ''' <summary>Job 23: saving the accrual-only mapping form replaces a batch's entry for an edited accrual instead of adding a second one beside it.</summary>
+    <Fact>
+    Public Sub AccrualOnlyMappingReplacesTheOldEntry()
+        _comodFiles.GarviDex = New clGarviDexSettings
+        Using f As New frmSettingsDBMap(False, modEnums.enmPayrollFormat.MYOB, New clGlobalSettings, "North", Cafe)
+            Dim maps = DirectCast(Member(f, "mMYOBAccrualMappings"), List(Of clGlobalSettings.MyobSettings.clAccrualMapping))
+            maps.Add(New clGlobalSettings.MyobSettings.clAccrualMapping("North", "Annual Leave", "OLD"))
+            maps.Add(New clGlobalSettings.MyobSettings.clAccrualMapping("South", "Annual Leave", "SOUTH"))
+            ' The designer gives the accrual grid no columns: here the accrual name and its mapping, as SetKeyFields fills them on screen.
+            f.grdAccruals.usrAdvanced = "100" & vbTab & "Accrual" & vbTab & "0" & vbTab & "1" & vbTab & "1" & vbLf & "100" & vbTab & "Mapping" & vbTab & "0" & vbTab & "0" & vbTab & "1"
+            f.grdAccruals.usrRows.Add("Annual Leave", New Object() {"Annual Leave", "NEW"})
+            Member(f, "StoreGridMappings", True)
+            Assert.Equal({"South|SOUTH", "North|NEW"}, maps.Select(Function(m) m.Batch & "|" & m.MYOBAccrual))
+        End Using
+    End Sub
+
     ''' <summary>Job 24: the staff import matches a payroll employee to a member by payroll code, zero-padded for Micropay, an active member before a terminated one.</summary>
     <Fact>
     Public Sub StaffImportMatchesPayrollCodesOfActiveStaff()
@@ -313,6 +329,18 @@ Public Class SettingsTests
         Assert.Equal(-1, MappingUtilsv2_0.modAPIMappingsv2_0.IndexOfEmployeeMYOBMap(m, "EMP7", "North", New List(Of String) From {"OT15"}))
         Assert.Equal(0, MappingUtilsv2_0.modAPIMappingsv2_0.IndexOfEmployeeMYOBMap(m, "EMP7", "North", New List(Of String)))
         Assert.Equal(-1, MappingUtilsv2_0.modAPIMappingsv2_0.IndexOfEmployeeMap(m, "Ord", "South"))
+    End Sub
+
+    ''' <summary>OK on the timesheet column order form for one batch keeps the orders saved for the other batches.</summary>
+    <Fact>
+    Public Sub TimesheetColumnOrderOfOtherBatchesIsKept()
+        Dim myob As New clGlobalSettings.MyobSettings
+        myob.TimesheetColumnOrder.Add(New clGlobalSettings.MyobSettings.clTimesheetColOrder("North", "Ord", 1))
+        myob.TimesheetColumnOrder.Add(New clGlobalSettings.MyobSettings.clTimesheetColOrder("South", "Ord", 2))
+        Using f As New frmTimesheetColumnOrder(New clGroups.clPayGroup, "North", myob)
+            Member(f, "btnOK_Click")
+        End Using
+        Assert.Equal({"South|Ord|2"}, myob.TimesheetColumnOrder.Select(Function(x) x.Batch & "|" & x.ColumnName & "|" & x.OrderNumber))
     End Sub
 
     ''' <summary>Job 24: an Ascender staff import row takes the code of the member it matches in the site's own staff list, not of the member at the same place in the shared list.</summary>
