@@ -268,6 +268,102 @@ Public Class RosterTests
         Assert.Equal(2, over.RosterDates.Count)
     End Sub
 
+    ''' <summary>Job 14: with all sites loaded, the roster's alerts read a member's availability at a site without their payroll code by their own code, not by the code matched at the site before.</summary>
+    <Fact>
+    Public Sub AllSitesAvailabilityIgnoresTheCodeMatchedAtAnEarlierSite()
+        Settings()
+        CasualPay()
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        Cloud.Session.modSession.Username = "harbourcafe"
+        Dim member As New Core.StaffListItem With {.ExternalPayrollCode = "P0001"}
+        GetType(Core.StaffListItem).GetField("msCode", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(member, "1")
+        _comodFiles.StaffAPI = New Core.StaffList
+        _comodFiles.StaffAPI.Items.Add(member)
+        _comodFiles.Avail = New clAvailability
+        ' Site A lists the member as code 9; at site B, 9 is someone else, off on Monday, and the member (1) is off on Tuesday.
+        Dim siteA As New clStaff
+        siteA.Add(New clStaff.Entry With {.Code = "9", .ExternalPayrollCode = "P0001"})
+        Dim siteB As New clAvailability
+        For Each off In {("9", 0), ("1", 1)}
+            Dim a = siteB.Add(off.Item1)
+            a.StartDate = Monday.AddDays(-7)
+            a.EndDate = Monday.AddDays(30)
+            a.rawDays(off.Item2).AvailabilityType = modEnums.enmAvailTypes.NOT_AT_ALL
+        Next
+        Dim noShifts = Function()
+                           Dim r As New clRoster
+                           For i = 0 To 13
+                               r.Days(i).Rows = New clRoster.clRows
+                           Next
+                           Return r
+                       End Function
+        Dim helpers = GetType(clStaff).Assembly.GetType("App.RosterHelpers")
+        Dim entries = CType(Activator.CreateInstance(helpers.GetField("RosterEntries").FieldType), Collections.IList)
+        entries.Add(Make("App.RosterHelpers+RosterEntry", "A", noShifts(), New clAvailability, siteA))
+        entries.Add(Make("App.RosterHelpers+RosterEntry", "B", noShifts(), siteB, New clStaff))
+        helpers.GetField("RosterEntries").SetValue(Nothing, entries)
+        Dim roster = noShifts()
+        For d = 0 To 1
+            Dim row As New clRoster.clRow With {.StaffCode = "1"}
+            row.Splits.Add(New clRoster.clSplit(New clPeriod(8, 0, 17, 0)))
+            roster.Days(d).Rows.Add(row)
+        Next
+        _comodFiles.Access = New clAccess With {.LoadAllSites = True, .IncludeAvailability = True}
+        Try
+            Dim alerts = modAlert.Alert(False, Monday, modEnums.enumRosterType.NORMAL_ROSTER, roster, Nothing, Nothing)
+            Assert.Equal({Monday.AddDays(1).ToString("ddd dd/MM/yyyy")}, alerts.Single(Function(a) a.StaffAlert = "Not Available").RosterDates)
+        Finally
+            _comodFiles.Access = New clAccess
+            helpers.GetField("RosterEntries").SetValue(Nothing, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>Publishing (modSportal.GetRosterDiff): a roster published only on its third day counts as published, and as was-published against itself.</summary>
+    <Fact>
+    Public Sub RosterPublishedOnlyMidweekCountsAsPublished()
+        Dim r As New Core.Roster(Monday, Monday.AddDays(6))
+        For i = 0 To 6
+            r.Days(Monday.AddDays(i)) = New Core.Roster.Day With {.Published = (i = 2)}
+        Next
+        Dim isPub, wasPub, changed, deleted As Boolean
+        Dim fromDate, toDate As Date
+        modSportal.GetRosterDiff(Nothing, Nothing, Nothing, Nothing, r, r, Nothing, New Core.StaffList, False, isPub, wasPub, changed, deleted, fromDate, toDate)
+        Assert.True(isPub)
+        Assert.True(wasPub)
+        Assert.False(changed)
+    End Sub
+
+    ''' <summary>Job 8: the budget's hours view (uctBudget.FillHoursDT) keeps the row of a member missing from the staff list for a user who may see financials but not the admin ones.</summary>
+    <Fact>
+    Public Sub BudgetHoursViewKeepsARowOfAMemberMissingFromTheStaffList()
+        Settings()
+        Dim pgs = CasualPay()
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        Cloud.Session.modSession.Username = "harbourcafe"
+        Dim u As New clAccess.User("ann@harbour.test", "pw")
+        u(enumUserPerm.SEE_FINANCIALS) = True
+        _comodFiles.Access = New clAccess
+        _comodFiles.Access.Users.Add(u)
+        _comodFiles.Access.ForceLoggedInUserIndex(0)
+        Try
+            ' Code 9 worked 8 hours but is not in the timesheet's staff list.
+            Dim ts As New Core.Timesheet(Monday, Monday.AddDays(6)) With {.PayGroups = pgs.Current}
+            Dim sh As New Core.Timesheet.Shift With {.StaffCode = "9"}
+            Dim sp As New Core.Timesheet.Split With {.StartTime = Monday.AddHours(8), .EndTime = Monday.AddHours(16)}
+            sp.TSColumns(0).MinsNoSpanTimes1000 = 480 * 1000L
+            sh.Splits.Add(sp)
+            ts.Days(Monday).Shifts.Add(sh)
+            Dim sheet = WelroDex.TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(Monday, ts)
+            Using budget As New uctBudget
+                Dim wages, minutes As Single
+                Assert.Equal(1, budget.FillHoursDT(sheet, New List(Of String), wages, minutes).Rows.Count)
+                Assert.Equal(480.0F, minutes)
+            End Using
+        Finally
+            _comodFiles.Access = New clAccess
+        End Try
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>Clock times of an entry sort by time, a clock-out before a clock-in at the same minute, wherever they stood.</summary>
