@@ -784,4 +784,29 @@ Public Class PayrollExportTests
         End Try
     End Sub
 
+    ''' <summary>Timesheet accruals (ApplyGroupAccrualAdjustments, as ProcessAccrualsAndRecordOnLockedTimesheet runs it): an accrual on worked hours with a cap adds only the room left under the cap when the period passes it.</summary>
+    <Fact>
+    Public Sub ColumnAccrualPastItsCapAddsOnlyTheRoomLeft()
+        Dim dir = TempDir()
+        Try
+            Dim staff As New Core.StaffList
+            staff.Items.Add(Person("1", "E100"))
+            ' Monday: 900 minutes in OT15, the column the accrual is paid on; the cap is 600.
+            Dim sheet = Submitted(dir, staff, 0, 1, 900)
+            Dim pg = _comodFiles.Groups.GetPayGroupAt(Monday)
+            pg.Groups(0).Accruals.Add(New clGroups.clAccrual With {.Name = "Annual Leave", .Basis = modEnums.enmAccrualBasis.nz_accrue_worked, .AddTSCol = "OT15", .MaxMins = 600})
+            Dim member As New Core.StaffListItemWithState With {.PayGroup = "Casual", .OldStaffCode = "1"}
+            GetType(Core.APICustomMongoListMember(Of Long)).GetField("_id", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(member, 1L)
+            member.Sites.Add("harbourcafe")
+            Dim states As New Core.StaffListWithStates
+            states.Items.Add(member)
+            Dim adjustments As New Core.AccrualsList
+            GetType(AccrualUtilsv2_0.modAPIAccrualv2_0).InvokeMember("ApplyGroupAccrualAdjustments", All Or Reflection.BindingFlags.InvokeMethod, Nothing, Nothing,
+                New Object() {"harbourcafe", adjustments, sheet, pg, states, Monday, Monday.AddDays(6), False})
+            Assert.Equal(600.0F, adjustments.Items(0).Items("Annual Leave").Single.Minutes)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class
