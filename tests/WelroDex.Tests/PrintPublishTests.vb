@@ -190,6 +190,34 @@ Public Class PrintPublishTests
         End Using
     End Sub
 
+    ''' <summary>Job 13: a roster week printed one week before a 4-week rotation starts is headed as rotation week 4, counting back through the cycle.</summary>
+    <Fact>
+    Public Sub PrintedRosterBeforeTheRotationStartCountsBackThroughTheCycle()
+        Dim staff = Settings()
+        With _comodFiles.SiteSettings.RotatingRosters
+            .Use = True
+            .WeekCount = 4
+            .StartDate = Monday.AddDays(7)
+        End With
+        Dim data = modConvertToPrintableData.ConvertRosterData(Monday, WednesdayRoster(), New List(Of String), False, False, Cafe, "", "", False, modEnums.enmBreakPrinting.DO_NOT_PRINT_BREAKS, False, False, 0, False, "", False, modEnums.enmRosterSortOptions.SORT_BY_SURNAME, False, False, False, False, False, False, False, staff, New List(Of String), False)
+        Assert.Contains("Roster Week: Week 4", data.Sections(0).Title)
+    End Sub
+
+    ''' <summary>Job 13: the printed timesheet's notes section (ConvertSubmittedTimesheetData, as the timesheet form prints it) dates each day's note by day name, day and month.</summary>
+    <Fact>
+    Public Sub PrintedTimesheetNotesAreDatedByDayAndMonth()
+        Dim staff = Settings()
+        Dim submitted As New clSubmitted
+        submitted.DayNotes(2) = "Delivery at 9"
+        Using f As New Form
+            Dim data = modConvertToPrintableData.ConvertSubmittedTimesheetData(f, staff, Monday, submitted, False, False, False, False, False, False, "Harbour Cafe", False, False, False)
+            Dim cells = data.Sections(0).Rows(0).Cells
+            ' Mono's en-AU names end in a full stop ("Wed. 05 Mar.").
+            Assert.Matches("^Wed\.? 05 Mar\.?$", cells(0).Body.Text)
+            Assert.Equal("Delivery at 9", cells(1).Body.Text)
+        End Using
+    End Sub
+
     ''' <summary>Job 28: reallocation collates a member's timesheet fortnight and moves the row only when it holds paid minutes or adjustments.</summary>
     <Fact>
     Public Sub ReallocationMovesRowsWithPaidMinutesAndAdjustments()
