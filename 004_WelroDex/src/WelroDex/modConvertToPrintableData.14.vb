@@ -89,7 +89,7 @@ Partial Module modConvertToPrintableData
 				' With a weekly roster starting 20 days after the rotation start and WeekCount 4,
 				' this gives 20\7 = 2, 2 Mod 4 = 2, plus 1 = week 3. WeekCount must not be zero,
 				' because integer Mod by zero throws.
-				Dim RotatingWeekNumber As Integer = ((CInt(Math.Floor(DaysSpan.Days / If(GarviDex.FortnightlyRoster, 14, 7))) Mod RotatingRosterInfo.WeekCount) + RotatingRosterInfo.WeekCount) Mod RotatingRosterInfo.WeekCount + 1
+				Dim RotatingWeekNumber As Integer = RotationPeriodNumber(DaysSpan.Days, RotatingRosterInfo.WeekCount)
 				RotatingWeekText = "     Roster Week: " & If(GarviDex.FortnightlyRoster, "Fortnight ", "Week ") & "" & RotatingWeekNumber.ToString & ""
 			End If
 			RotatingRosterInfo = Nothing
@@ -472,6 +472,14 @@ Partial Module modConvertToPrintableData
 			PrintData.Sections.Item(PrintData.Sections.Count - 1).PrintAtBottomOfEachSection = GlobalSettings.Roster.TextToPrintAtBottom
 		End If
 	End Sub
+
+	' The rotation period (a week, or a fortnight on a fortnightly roster) that a day falls in,
+	' counted from 1 and wrapping by WeekCount. A day before the rotation start counts back
+	' through the cycle, so the period just before the start is the last one.
+	Friend Function RotationPeriodNumber(ByVal DaysSinceStart As Integer, ByVal WeekCount As Integer) As Integer
+		Dim Periods As Integer = CInt(Math.Floor(DaysSinceStart / If(GarviDex.FortnightlyRoster, 14, 7)))
+		Return (Periods Mod WeekCount + WeekCount) Mod WeekCount + 1
+	End Function
 
 #End Region
 End Module

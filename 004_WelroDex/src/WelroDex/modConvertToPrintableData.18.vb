@@ -121,7 +121,7 @@ Namespace WelroDex
                                     ' result is (elapsed periods Mod WeekCount) + 1. Example:
                                     ' weekly, a 3-week cycle and 14 days after StartDate gives 2
                                     ' Mod 3 + 1 = 3. At 21 days it gives 0 + 1 = 1.
-                                    Dim RotatingRosterWeekNo As Integer = (CInt(Math.Floor((TheDate - .StartDate).Days / If(GarviDex.FortnightlyRoster, 14, 7))) Mod .WeekCount + .WeekCount) Mod .WeekCount + 1
+                                    Dim RotatingRosterWeekNo As Integer = RotationPeriodNumber((TheDate - .StartDate).Days, .WeekCount)
                                     RotatingRosterText = vbLf & "(" & IIf(GarviDex.FortnightlyRoster, "Rotating Fortnight", "Rotating Week") & " " & RotatingRosterWeekNo.ToString & ")"
                                 End If
                             End With

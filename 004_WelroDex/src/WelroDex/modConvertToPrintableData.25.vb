@@ -49,7 +49,7 @@ Partial Public Module modConvertToPrintableData
                 ' with WeekCount 3: 20 \ 7 = 2, 2 Mod 3 = 2, so week 3. Mod needs WeekCount to be
                 ' non-zero.
                 Dim dsDaysSinceRotatingStartDate As TimeSpan = (dtStartDate - objRotating.StartDate)
-                Dim intRotatingWeek As Integer = ((CInt(Math.Floor(dsDaysSinceRotatingStartDate.Days / CInt(IIf(GarviDex.FortnightlyRoster, 14, 7)))) Mod objRotating.WeekCount) + objRotating.WeekCount) Mod objRotating.WeekCount + 1
+                Dim intRotatingWeek As Integer = RotationPeriodNumber(dsDaysSinceRotatingStartDate.Days, objRotating.WeekCount)
                 strRotatingInfo = StringTable.StringTable.GetMessageText(44902) & IIf(GarviDex.FortnightlyRoster, StringTable.StringTable.GetMessageText(247068), StringTable.StringTable.GetMessageText(247056)) & StringTable.StringTable.GetMessageText(4832) & intRotatingWeek.ToString & StringTable.StringTable.GetMessageText(16844)
             End If
             objRotating = Nothing
