@@ -318,9 +318,7 @@ Public Class uctCalendar
 
                 ' Draws straight away so the first cell shows as selected without waiting for a
                 ' paint.
-                Using g As Graphics = Me.CreateGraphics()
-                    _DrawCalendar(g)
-                End Using
+                DrawCalendarNow()
             End If
 
         Catch ex As Exception
@@ -388,9 +386,7 @@ Public Class uctCalendar
                 ' release is linear, so off-grid rows still give the right dates.
                 miDragBeginPoint.Y += 1
 
-                Using g As Graphics = Me.CreateGraphics()
-                    _DrawCalendar(g)
-                End Using
+                DrawCalendarNow()
 
             ElseIf MousePoint.Y >= miGridTop + GridHeight - 1 Then
                 ' Below the grid - scroll forward a row
@@ -417,9 +413,7 @@ Public Class uctCalendar
 
                 miDragBeginPoint.Y -= 1
 
-                Using g As Graphics = Me.CreateGraphics()
-                    _DrawCalendar(g)
-                End Using
+                DrawCalendarNow()
 
             Else
                 Dim HitPoint As Point = HitTest(MousePoint.X, MousePoint.Y)
@@ -435,9 +429,7 @@ Public Class uctCalendar
                 ' tick.
                 If miDragEndPoint.X <> NewEndPoint.X OrElse miDragEndPoint.Y <> NewEndPoint.Y Then
                     miDragEndPoint = _comodMain.Clone(NewEndPoint)
-                    Using g As Graphics = Me.CreateGraphics()
-                        _DrawCalendar(g)
-                    End Using
+                    DrawCalendarNow()
                 End If
             End If
 
@@ -476,14 +468,19 @@ Public Class uctCalendar
 
             RaiseEvent _DateRangeSelected(StartDate, EndDate)
 
-            Using g As Graphics = Me.CreateGraphics()
-                _DrawCalendar(g)
-            End Using
+            DrawCalendarNow()
         End If
     End Sub
 
 #End Region
 
+
+    ''' <summary>Draws the calendar at once, on a graphics object released afterwards.</summary>
+    Private Sub DrawCalendarNow()
+        Using g As Graphics = Me.CreateGraphics()
+            _DrawCalendar(g)
+        End Using
+    End Sub
 
     ''' <summary>Draws the calendar: the grid, the day names, the cell colours, the staff on leave, the dates and the month change lines.</summary>
     ''' <remarks></remarks>
