@@ -156,8 +156,9 @@ Public Class ucTopPanel2
                     ourform.Location = New Point(CInt(System.Windows.Forms.Cursor.Position.X - widthpercent * ourform.Width), System.Windows.Forms.Cursor.Position.Y - 20)
                     ' The drag start is set again as the cursor's offset from the drag source's
                     ' top-left, because the form moved under the cursor.
-                    mXPos = mDragSource.PointToClient(System.Windows.Forms.Cursor.Position).X
-                    mYPos = mDragSource.PointToClient(System.Windows.Forms.Cursor.Position).Y
+                    Dim grabPoint As Point = mDragSource.PointToClient(System.Windows.Forms.Cursor.Position)
+                    mXPos = grabPoint.X
+                    mYPos = grabPoint.Y
                     ShowMaxIcon(False)
                 Else
                     Dim newPosition As Point
@@ -299,7 +300,8 @@ Public Class ucTopPanel2
         If (Control.MouseButtons And Windows.Forms.MouseButtons.Left) <> Windows.Forms.MouseButtons.None Then
             ' The coordinates are relative to the control the drag started on, matching the
             ' drag start.
-            Dim dragArgs As New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, mDragSource.PointToClient(MousePosition).X, mDragSource.PointToClient(MousePosition).Y, 0)
+            Dim dragAt As Point = mDragSource.PointToClient(MousePosition)
+            Dim dragArgs As New MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, dragAt.X, dragAt.Y, 0)
             If TypeOf Me.Parent Is Global.System.Windows.Forms.Form Then
                 ' While the form is maximised, polling goes on without moving the form.
                 If CType(Me.Parent, Global.System.Windows.Forms.Form).WindowState = FormWindowState.Maximized Then
