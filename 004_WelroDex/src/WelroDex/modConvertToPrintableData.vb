@@ -282,7 +282,7 @@ Partial Public Module modConvertToPrintableData
         rowHeading = New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 14, System.Drawing.FontStyle.Bold, False)
         rowHeading.Cells.AddText(RES_Surname, -1, -1, -1, False, Nothing)
         rowHeading.Cells.AddText(RES_FirstName, -1, -1, -1, False, Nothing)
-        rowHeading.Cells.AddText("Date", -1, -1, -1, False, Nothing)
+        rowHeading.Cells.AddText(RES_DateTotalStaffNote, -1, -1, -1, False, Nothing)
 
         stblTerms.HeadingRows.Add(rowHeading)
         For i = 0 To submitTerms.Count - 1
