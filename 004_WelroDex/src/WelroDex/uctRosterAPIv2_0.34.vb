@@ -93,6 +93,15 @@ Partial Class uctRosterAPIv2_0
         End Select
     End Sub
 
+    Private Shared moAlertButtonFont As Font
+
+    Private Sub SetAlertButtonFont(btn As Button, eStyle As FontStyle)
+        Dim oOldFont As Font = moAlertButtonFont
+        moAlertButtonFont = New Font("Arial", 8.75F, eStyle)
+        btn.Font = moAlertButtonFont
+        If oOldFont IsNot Nothing Then oOldFont.Dispose()
+    End Sub
+
     Private Sub UpdateAlertButton()
 
         ' While a capture is in progress, the main form is left alone and the alert data is passed
@@ -108,12 +117,12 @@ Partial Class uctRosterAPIv2_0
             If .Alerts.Count > 0 Then
                 .btnAlerts.Text = "Alerts (" & CStr(.Alerts.Count) & ")"
                 .btnAlerts.TextAlign = ContentAlignment.BottomCenter
-                .btnAlerts.Font = New Font("Arial", 8.75F, FontStyle.Bold)
+                SetAlertButtonFont(.btnAlerts, FontStyle.Bold)
                 .btnAlerts.Image = GetExclamationIcon()
                 .btnAlerts.ImageAlign = ContentAlignment.TopCenter
             Else
                 .btnAlerts.Text = "Alerts"
-                .btnAlerts.Font = New Font("Arial", 8.75F, FontStyle.Regular)
+                SetAlertButtonFont(.btnAlerts, FontStyle.Regular)
                 .btnAlerts.TextAlign = ContentAlignment.MiddleCenter
                 .btnAlerts.Image = Nothing
             End If
