@@ -181,7 +181,7 @@ Partial Friend Class uctRosterAPIv2_0
             lblNewLookTime.Parent = GetShiftControlParent()
             lblNewLookTime.AutoSize = False
             lblNewLookTime.SetBounds(0, STAFF_STRIP_HEIGHT, SHIFT_SELECTORS_LEFT, TIME_STRIP_HEIGHT)
-            lblStaff.TextAlign = ContentAlignment.MiddleLeft
+            lblNewLookTime.TextAlign = ContentAlignment.MiddleLeft
             lblNewLookTime.Text = StringTable.StringTable.GetMessageText(578560)
             lblNewLookTime.Font = New Font(lblNewLookTime.Font.FontFamily, 10.0F, FontStyle.Bold)
             lblNewLookTime.BackColor = Color.FromArgb(255, 243, 243, 243)
