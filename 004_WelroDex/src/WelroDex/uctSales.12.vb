@@ -22,7 +22,7 @@ Partial Public Class uctSales
 
         ' Template rosters get no date range. Otherwise the end date is the start plus 13 days
         ' when fortnightly, or plus 6 when weekly, so both ends are included.
-        sCol = fPrint.Sections.Add(_comodFiles.GarviDex.Sites(0).FullSiteName & " Roster for " & IIf(_comodFiles.GarviDex.FortnightlyRoster, "20 Sep", "") &
+        sCol = fPrint.Sections.Add(_comodFiles.GarviDex.Sites(0).FullSiteName & " Roster for " & IIf(_comodFiles.GarviDex.FortnightlyRoster, "Fortnight", "") &
                                    If(App.RosterHelpers.RosterType = enumRosterType.TEMPLATE, "", " for week commencing " & Format(App.RosterHelpers.RosterDate, "dd-MMM-yyyy") _
                                                 & " to " & If(_comodFiles.GarviDex.FortnightlyRoster, Format(App.RosterHelpers.RosterDate.AddDays(13), "dd-MMM-yyyy"), Format(App.RosterHelpers.RosterDate.AddDays(6), "dd-MMM-yyyy"))),
                               12, 30)
@@ -70,7 +70,7 @@ Partial Public Class uctSales
             sCol.ApplyColumnStyle(iCol, enumTextAlignment.MiddleRight, 10, FontStyle.Regular, clPrintData.enumBorders.All)
         Next iCol
 
-        sCol.ApplyColumnStyle(grdSales.Cols.Count, enumTextAlignment.MiddleRight, 10, FontStyle.Bold, clPrintData.enumBorders.All)
+        sCol.ApplyColumnStyle(grdSales.Cols.Count - 1, enumTextAlignment.MiddleRight, 10, FontStyle.Bold, clPrintData.enumBorders.All)
 
         ' The footer is set only for a positive total, rounded to 2 decimals. A zero or negative
         ' total leaves it unset.
