@@ -66,7 +66,7 @@ Partial Public Class uctSales
                 ' If the column lookup returns a negative index, the value is not written.
                 If week_column >= 0 Then
                     CallByName(week_cell, StringTable.StringTable.GetMessageText(529106), CallType.Let, week_column, FormattedCellValue(RowIndex, Values(cell_ref)))
-                    week_total_value = grdSales.GetCellRange(RowIndex, week_column)
+                    week_total_value = grdSales.GetCellRange(RowIndex, week_column).Style
                     ' A fresh GUID is made for each cell, so any style created below is named for
                     ' that one cell.
                     NewGUID = System.Guid.NewGuid()
