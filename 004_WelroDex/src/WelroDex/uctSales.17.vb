@@ -210,7 +210,7 @@ Partial Public Class uctSales
 
             End If
 
-            _RecalSalesPerLabourHrs(vBaseRow, ACT_SALES_LINE_OFFSET, ACT_HRS_LINE_OFFSET, ACT_SALES_PER_LABOUR_HOUR_LINE_OFFSET, e.Col)
+            _RecalSalesPerLabourHrs(vRow, ACT_SALES_LINE_OFFSET, ACT_HRS_LINE_OFFSET, ACT_SALES_PER_LABOUR_HOUR_LINE_OFFSET, e.Col)
 
         ElseIf _comodFiles.GarviDex.ShowXLottoFigures AndAlso vBaseRow Mod LINES_PER_DEPARTMENT = XLOTTO_LINE_OFFSET Then
 
@@ -248,7 +248,7 @@ Partial Public Class uctSales
 
             End If
 
-            _RecalcPercentage(vSalesRow, PROJ_WAGES_LINE_OFFSET, PROJ_SALES_LINE_OFFSET, PROJ_WAGE_PCNT_LINE_OFFSET, e.Col)
+            _RecalcPercentage(vSalesRow - grdSales.Rows.Fixed, PROJ_WAGES_LINE_OFFSET, PROJ_SALES_LINE_OFFSET, PROJ_WAGE_PCNT_LINE_OFFSET, e.Col)
 
             If _comodFiles.GarviDex.UseCostCentres AndAlso _comodFiles.GarviDex.ForceSalesByCostCentre Then
 
