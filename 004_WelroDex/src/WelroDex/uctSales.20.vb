@@ -61,7 +61,7 @@ Inherits System.Windows.Forms.UserControl
 
         ElseIf mbSplitSales Then
 
-            ' In split mode, the "Sales" block's cell keeps whatever style it already had.
+            ' In split mode, the "Sales" block's cell uses the normal style.
             If sDeptCode <> "Sales" Then
 
                 ' Each department style is created once, and its colours are read only at that
@@ -79,6 +79,10 @@ Inherits System.Windows.Forms.UserControl
                 End If
 
                 grdSales.SetCellStyle(TopRowIndex + PCLineOffset, Actual_Col_Index, grdSales.Styles(sDeptCode))
+
+            Else
+
+                grdSales.SetCellStyle(TopRowIndex + PCLineOffset, Actual_Col_Index, grdSales.Styles.Normal)
 
             End If
 
