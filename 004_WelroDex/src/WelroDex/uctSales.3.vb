@@ -254,7 +254,7 @@ Partial Public Class uctSales
 
             'fortnight variance is actuals minus projected over both weeks
             totalVariance = 0
-            If showPcnt Then totalVariance = actualWagePercent + actualWagePercentWeek2 - (projectedWagePercent + projectedWagePercentWeek2)
+            If showPcnt Then totalVariance = CalculateWagePercentage(totalActualWage + totalActualWageWeek2, totalActualSales + totalActualSalesWeek2) - CalculateWagePercentage(totalProjectedWage + totalProjectedWageWeek2, totalProjectedSales + totalProjectedSalesWeek2)
             rowValues.Add(Format(totalVariance, CStr(GetResourceString(1008350))))
         End If
 
