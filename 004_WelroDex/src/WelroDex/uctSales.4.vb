@@ -130,7 +130,7 @@ Partial Public Class uctSales
         RowValues.Add(Format(TotalProjectedSales, "0.00"))
 
         If wc.GarviDex.FortnightlyRoster Then
-            For J = 7 To SalesData(SalesIndex).HoursVariance.Count - 1
+            For J = 7 To SalesData(SalesIndex).ProjectedSalesPerLabourHour.Count - 1
                 SecondWeekDayProjectedSales = SalesData(SalesIndex).ProjectedSalesPerLabourHour(J)
                 RowValues.Add(Format(SecondWeekDayProjectedSales, "0.00"))
                 SecondWeekProjectedSales += SecondWeekDayProjectedSales
