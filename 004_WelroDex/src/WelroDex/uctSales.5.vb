@@ -155,7 +155,8 @@ Partial Public Class uctSales
                         grdSales.StartEditing()
                     End If
                 End If
-            ElseIf tbx.SelectionStart = 0 Then
+            End If
+            If tbx.SelectionStart = 0 Then
                 If e.KeyData = Keys.Left Then
                     ' Column 0 holds the row header, so moving left stops at column 1.
                     If e.Col > 1 Then
