@@ -55,6 +55,7 @@ Partial Public Class uctSales
         ' During capture the existing grid is reused, so it keeps its own anchor, parent and
         ' position.
         If Not AppSettings.ControlHelpers.CaptureInProgress Then
+            If grdSales IsNot Nothing Then CType(grdSales, C1FlexGrid).Dispose()
             grdSales = New C1FlexGrid()
         End If
 
@@ -214,6 +215,9 @@ Partial Public Class uctSales
 
         CallByName(grdSales, StringTable.StringTable.GetMessageText(1009486), CallType.Method)
         CallByName(grdSales, StringTable.StringTable.GetMessageText(1009514), CallType.Method)
+        RemoveHandler CType(grdSales, C1FlexGrid).AfterEdit, AddressOf grd_AfterEdit
+        RemoveHandler CType(grdSales, C1FlexGrid).KeyDownEdit, AddressOf grdSales_KeyDownEdit
+        RemoveHandler CType(grdSales, C1FlexGrid).KeyDown, AddressOf grdSales_keydown
         AddHandler CType(grdSales, C1FlexGrid).AfterEdit, AddressOf grd_AfterEdit
         AddHandler CType(grdSales, C1FlexGrid).KeyDownEdit, AddressOf grdSales_KeyDownEdit
         AddHandler CType(grdSales, C1FlexGrid).KeyDown, AddressOf grdSales_keydown
