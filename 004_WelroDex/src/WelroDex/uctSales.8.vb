@@ -32,11 +32,13 @@ Namespace WelroDex
                         End If
                     End If
 
-                    crSales.ForeColor = foreColor
-                    crSales.BackColor = backColor
-                    ' Only the last column is coloured here. StyleGrid colours columns 1 to
-                    ' ColumnCount - 1.
-                    CType(grdSales, C1.Win.C1FlexGrid.C1FlexGrid).SetCellStyle(SalesIndex * TOTAL_ROWS + SalesRow + 1, ColumnCount - 1, crSales)
+                    If crSales IsNot Nothing Then
+                        crSales.ForeColor = foreColor
+                        crSales.BackColor = backColor
+                        ' Only the last column is coloured here. StyleGrid colours columns 1 to
+                        ' ColumnCount - 1.
+                        CType(grdSales, C1.Win.C1FlexGrid.C1FlexGrid).SetCellStyle(SalesIndex * TOTAL_ROWS + SalesRow + 1, ColumnCount - 1, crSales)
+                    End If
                 End If
             End If
         End Sub
@@ -65,9 +67,11 @@ Namespace WelroDex
                             End If
                         End If
 
-                        crSales.ForeColor = foreColor
-                        crSales.BackColor = backColor
-                        CType(grdSales, C1.Win.C1FlexGrid.C1FlexGrid).SetCellStyle(SalesIndex * TOTAL_ROWS + SalesRow + 1, DataCol, crSales)
+                        If crSales IsNot Nothing Then
+                            crSales.ForeColor = foreColor
+                            crSales.BackColor = backColor
+                            CType(grdSales, C1.Win.C1FlexGrid.C1FlexGrid).SetCellStyle(SalesIndex * TOTAL_ROWS + SalesRow + 1, DataCol, crSales)
+                        End If
                     Next
                 End If
             End If
