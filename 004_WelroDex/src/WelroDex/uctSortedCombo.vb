@@ -84,9 +84,11 @@ Public Class uctSortedCombo
             Return Me.mSorter.GetSortType()
         End Get
         Set(ByVal Value As SortTypes)
-            ' Any assignment replaces the list with an empty one, so entries added earlier are no
-            ' longer found by key and are no longer sorted.
+            ' Any assignment replaces the list with a new one holding the same entries in the same
+            ' order; the new sort type applies from the next sorting Add or RefreshAndSort.
+            Dim loOld As SortedItemList = Me.mSorter
             Me.mSorter = New SortedItemList(Value)
+            Me.mSorter.AddRange(loOld)
         End Set
     End Property
 
@@ -455,15 +457,14 @@ Public Class uctSortedCombo
             Dim liCTR As Integer = 0
 
             Do Until liCTR > liMax
-                ' String keys compare by value. Any other key matches only the same object
-                ' reference, so an equal number in a different box is not found here, though
-                ' IndexOf finds it.
+                ' String keys compare by value. Any other key matches through Object.Equals, so an
+                ' equal number in a different box is found here, as in IndexOf.
                 If TypeOf KeyValue Is String Then
                     If MyBase.Item(liCTR).KeyValue = KeyValue Then
                         Return True
                     End If
                 Else
-                    If MyBase.Item(liCTR).KeyValue Is KeyValue Then
+                    If Object.Equals(MyBase.Item(liCTR).KeyValue, KeyValue) Then
                         Return True
                     End If
                 End If
