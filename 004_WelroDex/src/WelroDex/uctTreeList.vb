@@ -109,7 +109,7 @@ Namespace WelroDex
             ''' </summary>
             Public Sub RemoveSubItem(ByVal Index As Integer)
 
-                If Index <= Me.mSubItems.Count Then
+                If Index > 0 AndAlso Index <= Me.mSubItems.Count Then
 
                     Me.mSubItems.RemoveAt(Index - 1)
 
@@ -552,7 +552,7 @@ Namespace WelroDex
 
             Public Overloads Sub Add(ByVal Value As System.Windows.Forms.ColumnHeader)
 
-                MyBase.Add(CType(Value, ListViewColumn))
+                MyBase.Add(If(TryCast(Value, ListViewColumn), New ListViewColumn(Value.Text, Value.Width)))
 
                 Me.lvwOwner.Columns.Add(Value)
 
@@ -596,7 +596,7 @@ Namespace WelroDex
 
             Public Overloads Sub Insert(ByVal Index As Integer, ByVal Value As System.Windows.Forms.ColumnHeader)
 
-                MyBase.Insert(Index, CType(Value, ListViewColumn))
+                MyBase.Insert(Index, If(TryCast(Value, ListViewColumn), New ListViewColumn(Value.Text, Value.Width)))
 
                 Me.lvwOwner.Columns.Insert(Index, Value)
 
@@ -638,9 +638,9 @@ Namespace WelroDex
 
                 ' The index is captured before removal, because IndexOf would not find the column
                 ' afterwards.
-                Dim iIndex As Integer = Me.IndexOf(CType(Column, ListViewColumn))
+                Dim iIndex As Integer = Me.lvwOwner.Columns.IndexOf(Column)
 
-                MyBase.Remove(CType(Column, ListViewColumn))
+                If iIndex >= 0 Then MyBase.RemoveAt(iIndex)
 
                 Me.lvwOwner.Columns.Remove(Column)
 
@@ -801,7 +801,7 @@ Namespace WelroDex
 
                     Case HorizontalAlignment.Center
 
-                        tfAlignment = TextFormatFlags.VerticalCenter
+                        tfAlignment = TextFormatFlags.HorizontalCenter
 
                 End Select
 
@@ -831,7 +831,9 @@ Namespace WelroDex
                     renDrawBounds.Height = renDrawBounds.Height - 1
                     renDrawBounds.Width = renDrawBounds.Width - 1
 
-                    .Graphics.FillRectangle(New SolidBrush(colBackColour), renDrawBounds)
+                    Using sbBackground As New SolidBrush(colBackColour)
+                        .Graphics.FillRectangle(sbBackground, renDrawBounds)
+                    End Using
 
                     Me.nhOffset.Height = 16
                     Me.nhOffset.Width = 16
@@ -858,7 +860,7 @@ Namespace WelroDex
                     End If
 
                     Me.nhOffset.Height = .Bounds.Height
-                    Me.nhOffset.Width = .Bounds.Width - iTextLeft
+                    Me.nhOffset.Width = Math.Max(.Bounds.Right - iTextLeft, 1)
                     Me.nhOffset.X = iTextLeft
                     Me.nhOffset.Y = .Bounds.Y
 
@@ -868,6 +870,8 @@ Namespace WelroDex
 
                         .Graphics.FillRectangle(lgbBackground, Me.nhOffset)
 
+                        lgbBackground.Dispose()
+
                         TextRenderer.DrawText(.Graphics, Me.NodesList(.ItemIndex).Text, fnFont, Me.nhOffset, SystemColors.HighlightText, tfTextFormat)
 
                     Else
@@ -875,6 +879,8 @@ Namespace WelroDex
                         TextRenderer.DrawText(.Graphics, Me.NodesList(.ItemIndex).Text, fnFont, Me.nhOffset, colForeColour, tfTextFormat)
 
                     End If
+
+                    If fnFont IsNot CType(.Item, ListViewItem).Font Then fnFont.Dispose()
 
                 Else
 
@@ -895,13 +901,17 @@ Namespace WelroDex
                     renDrawBounds.Height = renDrawBounds.Height - 1
                     renDrawBounds.Width = renDrawBounds.Width - 1
 
-                    .Graphics.FillRectangle(New SolidBrush(colSelectedBackColour), renDrawBounds)
+                    Using sbSelectedBackground As New SolidBrush(colSelectedBackColour)
+                        .Graphics.FillRectangle(sbSelectedBackground, renDrawBounds)
+                    End Using
 
                     If (.ItemState And ListViewItemStates.Selected) <> 0 Then
 
                         lgbSelectedBackground = Me.LinearGradientBrush()
 
                         .Graphics.FillRectangle(lgbSelectedBackground, .Bounds)
+
+                        lgbSelectedBackground.Dispose()
 
                         TextRenderer.DrawText(.Graphics, Me.NodesList(.ItemIndex)(.ColumnIndex), fnSelectedFont, .Bounds, SystemColors.HighlightText, tfTextFormat)
 
@@ -910,6 +920,8 @@ Namespace WelroDex
                         TextRenderer.DrawText(.Graphics, Me.NodesList(.ItemIndex)(.ColumnIndex), fnSelectedFont, .Bounds, colSelectedForeColour, tfTextFormat)
 
                     End If
+
+                    If fnSelectedFont IsNot .Item.Font Then fnSelectedFont.Dispose()
 
                 End If
 
@@ -1275,6 +1287,7 @@ Namespace WelroDex
             While iIndex <= iLast
 
                 Me.mNodes(iIndex).ClearSubItems()
+                Me.RecursivelyClearSubItems(Me.mNodes(iIndex).Nodes)
 
                 iIndex = iIndex + 1
 
