@@ -30,7 +30,10 @@ Namespace WelroDex
          Dim tealRanges As clsSkin2.clThemeColorRanges = skin2.ColorRanges(clsSkin2.ethemeColors.Teal)
          Dim rotateRanges As clsSkin2.clThemeColorRanges = skin2.ColorRanges(GetNextPanelColor(skin2, CInt(tealRanges.ThemeEnum)))
          Me.BackColor = skin2.CurrentTheme.FormBody.BackColor.Value
-         Me.Controls.RemoveByKey(GetResourceString(1011946))
+         ReturnPanelButtons(GetResourceString(1012022) & grpTemplate.Name, grpTemplate)
+         ReturnPanelButtons(Msg.GetMessageText(1012022) & grpRotate.Name, grpRotate)
+         Dim oldWelcomeCtl As Control = Me.Controls(GetResourceString(1011946))
+         If oldWelcomeCtl IsNot Nothing Then oldWelcomeCtl.Dispose()
          Dim maxWidth As Integer = 0
 
          'Remove controls left over from a previous load
@@ -142,7 +145,7 @@ Namespace WelroDex
          Else
             templatePanel.rhsPanel.Width = (maxWidth + 10) * 2
             templatePanel.rhsPanel.Height = 325
-            templatePanel.Width = templatePanel.lhspanel.Width + 200 + 10
+            templatePanel.Width = templatePanel.lhspanel.Width + (maxWidth + 10) * 2 + 10
             templatePanel.Height = 325
          End If
 
@@ -565,6 +568,19 @@ Namespace WelroDex
                End If
             End If
          Next
+      End Sub
+
+      ''' <summary>
+      ''' Moves the buttons of a panel built by an earlier load back into their original group, and
+      ''' releases that panel, which this load builds anew.
+      ''' </summary>
+      Private Sub ReturnPanelButtons(panelName As String, target As Control)
+         Dim oldPanel As ImageCardControl = TryCast(Me.Controls(panelName), ImageCardControl)
+         If oldPanel Is Nothing Then Exit Sub
+         For i As Integer = oldPanel.rhsPanel.Controls.Count - 1 To 0 Step -1
+            target.Controls.Add(oldPanel.rhsPanel.Controls(i))
+         Next
+         oldPanel.Dispose()
       End Sub
    End Class
 End Namespace
