@@ -46,7 +46,9 @@ Partial Friend Class uctWelcome
       Select Case CtrlName
         Case StringResources2.StringTable.GetMessageText(763708), StringResources2.StringTable.GetMessageText(1010600), StringResources2.StringTable.GetMessageText(1011960), StringResources2.StringTable.GetMessageText(1011992), StringResources2.StringTable.GetMessageText(1011522), StringResources2.StringTable.GetMessageText(30152)
         Case Else
+          Dim RemovedCtrl As Control = Me.Controls(indx)
           Me.Controls.RemoveAt(indx)
+          If RemovedCtrl IsNot vsbMain Then RemovedCtrl.Dispose()
       End Select
     Next
 
