@@ -157,7 +157,7 @@ Partial Friend Class uctWelcome
             pic.BackgroundImage = Nothing
             pic.BackColor = Color.Red
             pic.Visible = False
-            Me.ParentForm.BackgroundImage = Nothing
+            If Me.ParentForm IsNot Nothing Then Me.ParentForm.BackgroundImage = Nothing
             Me.BackgroundImage = Nothing
             Me.BackColor = Color.Transparent
         End If
