@@ -1,7 +1,7 @@
 Namespace WelroDex
 Public Class ucthd3
 
-    Dim tmr1 As Timer
+    Dim tmr1 As New Timer
     Private sValues1() As String
     Private sValues2() As String
 
