@@ -51,14 +51,15 @@ Namespace WelroDex
                     ' The email is left out unless a name is also set, and with no name the
                     ' ORGANIZER line is skipped.
                     If OrganizerName IsNot Nothing Then
-                        result = "CN=" & OrganizerName
-                        If OrganizerEmail IsNot Nothing Then
-                            result = result & ":MAILTO:" & OrganizerEmail
-                        End If
+                        result = "CN=" & OrganizerName & ":MAILTO:" & OrganizerEmail
                     End If
                     Return result
                 End Get
             End Property
+            Private Shared Function EscapeText(value As String) As String
+                If value Is Nothing Then Return ""
+                Return value.Replace("\", "\\").Replace(";", "\;").Replace(",", "\,").Replace(vbCrLf, "\n").Replace(vbCr, "\n").Replace(vbLf, "\n")
+            End Function
             Public Overrides Function ToString() As String
                 Dim builder As New System.Text.StringBuilder
 
@@ -66,7 +67,7 @@ Namespace WelroDex
                 builder.AppendFormat("UID:{0}{1}", UID, Environment.NewLine)
                 builder.AppendFormat("SUMMARY:{0}{1}", Summary, Environment.NewLine)
                 If Organizer <> "" Then
-                    builder.AppendFormat("ORGANIZER:{0}{1}", Organizer, Environment.NewLine)
+                    builder.AppendFormat("ORGANIZER;{0}{1}", Organizer, Environment.NewLine)
                 End If
                 builder.AppendFormat("LOCATION:{0}{1}", Location, Environment.NewLine)
 
@@ -76,7 +77,7 @@ Namespace WelroDex
                     ' value as UTC.
                     builder.AppendFormat("DTSTART:{0}{1}", GetUTCTime(DTStart, TimeZone).ToString("yyyyMMddTHHmmssZ"), Environment.NewLine)
                     builder.AppendFormat("DTEND:{0}{1}", GetUTCTime(DTEnd, TimeZone).ToString("yyyyMMddTHHmmssZ"), Environment.NewLine)
-                    builder.AppendFormat("DTSTAMP:{0}{1}", GetUTCTime(Now, TimeZone).ToString("yyyyMMddTHHmmssZ"), Environment.NewLine)
+                    builder.AppendFormat("DTSTAMP:{0}{1}", DateTime.UtcNow.ToString("yyyyMMddTHHmmssZ"), Environment.NewLine)
                 Else
                     ' Without a Z, calendar apps read these as floating times in the viewer's own
                     ' zone.
@@ -85,7 +86,7 @@ Namespace WelroDex
                     builder.AppendFormat("DTSTAMP:{0}{1}", Now.ToString("yyyyMMddTHHmmss"), Environment.NewLine)
                 End If
 
-                builder.AppendFormat("DESCRIPTION:{0}{1}", Description, Environment.NewLine)
+                builder.AppendFormat("DESCRIPTION:{0}{1}", EscapeText(Description), Environment.NewLine)
 
                 ' The URL line is written only for a non-empty value.
                 If URL IsNot Nothing Then
