@@ -27,6 +27,7 @@ Partial Friend Class MenuItem2
         MenuId = id
         MenuText = text
         MenuType = kind
+        MenuTag = tag
         ' Only SubMenu entries get an empty list; every other kind keeps SubItems as Nothing, so
         ' check before iterating.
         If MenuType = MenuKind.SubMenu Then
