@@ -462,7 +462,7 @@ Partial Public Class Core
             End If
             ' redirect_uri is built from ROUTING_SERVER, so that must be set before calling. The
             ' scope is escaped, so "api offline_access" is sent as "api%20offline_access".
-            outAuthURL &= String.Format("/identity/connect/authorize?response_type=code&client_id={0}&redirect_uri={1}&scope={2}&state={3}:{4}",
+            outAuthURL &= String.Format("identity/connect/authorize?response_type=code&client_id={0}&redirect_uri={1}&scope={2}&state={3}:{4}",
                                         Uri.EscapeDataString(ClientId),
                                         Uri.EscapeDataString(String.Format("https://{0}/myobadvanced", ROUTING_SERVER)),
                                         Uri.EscapeDataString("api offline_access"),
