@@ -44,6 +44,7 @@ Partial Public Class Core
                 ' False.
                 If Not bFound Then
                     nRemuneration = New ATOPayEvent.Employee.Remuneration
+                    nRemuneration.IncomeType = DesiredIncomeType
                     inoutFYTDTotals.Remuneration.Add(nRemuneration)
                 End If
 
