@@ -337,6 +337,8 @@ Partial Public Class Core
                             OrigRoster = JSONDeserialise(Of Roster)(JSONSerialise(lResult.ReadItem))
                             UpdatedRoster = JSONDeserialise(Of Roster)(JSONSerialise(lResult.ReadItem))
                         End If
+                        CreateMissingDaysAndNullDepartmentInfo(StartDate, UpdatedRoster.EndDate, OrigRoster)
+                        CreateMissingDaysAndNullDepartmentInfo(StartDate, UpdatedRoster.EndDate, UpdatedRoster)
                     End If
                     RefreshLocalCopies.RefreshFailed = lResult.ReadItemFailed
                     RefreshLocalCopies.FailReason = lResult.ReadItemFailReason
