@@ -33,7 +33,7 @@ Partial Public Class Core
         RemainderLen = Bytes.Length Mod CHUNK_SIZE_BYTES
 
         HowManyParts = Bytes.Length \ CHUNK_SIZE_BYTES
-        If RemainderLen > 0 Then
+        If RemainderLen > 0 OrElse HowManyParts = 0 Then
             HowManyParts += 1
         End If
 
@@ -492,8 +492,8 @@ Partial Public Class Core
         If Update.Replace(" ", "") = "{}" Then
             'Data hasn't changed, no need to update
             If RefreshLocalCopies.DoRefresh Then
-                ' The refreshed copies are read with 2000-01-01 as both start and end date.
-                Return GetTemplates(Client, New Date(2000, 1, 1), New Date(2000, 1, 1), Name, OrigTemplate, UpdatedTemplate, outError)
+                ' The refreshed copies are read with the updated template's own start and end dates.
+                Return GetTemplates(Client, UpdatedTemplate.StartDate, UpdatedTemplate.EndDate, Name, OrigTemplate, UpdatedTemplate, outError)
             Else
                 Return True
             End If
