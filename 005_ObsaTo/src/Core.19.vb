@@ -71,14 +71,14 @@ Partial Public Class Core
 		Dim LastCharRead As Char?
 		Dim Schema As clsSBSchema = Nothing
 		' Schemas are built once per type and shared across threads, so lookup and insert
-		' happen under one lock. The key is the type's Name only, without its namespace.
+		' happen under one lock. The key is the type's FullName, including its namespace.
 		SyncLock Schemas
-			If Not Schemas.TryGetValue(GetType(T).Name, Schema) Then
+			If Not Schemas.TryGetValue(GetType(T).FullName, Schema) Then
 				'Need to create
 				Schema = New clsSBSchema
 				Schema.AddRoot(Of T)()
 				GetNodeSBSchema(GetType(T).Name, Schema, GetType(T))
-				Schemas.Add(GetType(T).Name, Schema)
+				Schemas.Add(GetType(T).FullName, Schema)
 			End If
 		End SyncLock
 		
@@ -122,17 +122,17 @@ Partial Public Class Core
 	
 
 	Private Sub StringFromJSONObject(ByVal JSONObject As JSONObject, ByRef sBuilder As StringBuilder)
-		sBuilder.Append("{")
 		If JSONObject Is Nothing Then
 			sBuilder.Append("null")
 		Else
+			sBuilder.Append("{")
 			For i As Integer = 0 To JSONObject.Count - 1
 				sBuilder.Append(EscapeJSONStringName(JSONObject(i).Name) & ":")
 				StringFromJSONValue(JSONObject(i).Value, sBuilder)
 				If i < JSONObject.Count - 1 Then sBuilder.Append(",")
 			Next
+			sBuilder.Append("}")
 		End If
-		sBuilder.Append("}")
 	End Sub
 	Private Sub StringFromJSONPair(ByVal JSONPair As JSONPair, ByRef sBuilder As StringBuilder)
 		sBuilder.Append(EscapeJSONStringName(JSONPair.Name) & ":")
@@ -161,7 +161,7 @@ Partial Public Class Core
 				Case JSONValue.Type.LONG
 					sBuilder.Append("NumberLong(" & .NumVal.ToString & ")")
 				Case JSONValue.Type.NUMBER
-					sBuilder.Append(.NumVal.ToString)
+					sBuilder.Append(.NumVal.ToString(System.Globalization.CultureInfo.InvariantCulture))
 				Case JSONValue.Type.OBJECT
 					StringFromJSONObject(.ObjVal, sBuilder)
 				Case JSONValue.Type.OBJECT_ID
@@ -191,7 +191,7 @@ Partial Public Class Core
 		n = n.Replace(vbTab, "\t")
 		For i As Integer = n.Count - 1 To 0 Step -1
 			If AscW(n(i)) > 255 Then 'extended characters are escaped as \uXXXX
-				Dim b() As Byte = System.Text.Encoding.Unicode.GetBytes(n(i))
+				Dim b() As Byte = {CByte(Convert.ToInt32(n(i)) And &HFF), CByte(Convert.ToInt32(n(i)) >> 8)}
 				Dim hex1 As String = b(1).ToString("X2")
 				Dim hex2 As String = b(0).ToString("X2")
 				n = n.Substring(0, i) & "\u" & hex1 & hex2 & n.Substring(i + 1)
@@ -591,7 +591,8 @@ ContinueRecursing:
 						' :" yields "ab ". A quote inside an unquoted name is rejected.
 						Case ":"c
 							'we have the name at the moment
-							Return sBuilder.ToString
+							If Not QuoteFound Then Return sBuilder.ToString
+							sBuilder.Append(outLastCharRead)
 						Case "\"c
 							IsEscaped = True
 						Case Else
