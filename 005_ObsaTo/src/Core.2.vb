@@ -69,8 +69,8 @@ Partial Public Class Core
     ''' false otherwise.</returns>
     Public Function UpdateAccess(ByVal AuditDescription As String,
                                  ByVal Client As String,
-                                 ByVal OrigAccess As Access,
-                                 ByVal UpdatedAccess As Access,
+                                 ByRef OrigAccess As Access,
+                                 ByRef UpdatedAccess As Access,
                                  ByRef RefreshLocalCopies As LocalCopyRefresh,
                                  ByRef outWarnings As List(Of String),
                                  ByRef outError As String) As Boolean
@@ -458,7 +458,7 @@ Partial Public Class Core
     End Function
 
     ''' <summary>
-    ''' Follows the same pattern as UpdateAccess, but its copies are ByRef, so refreshed data
+    ''' Follows the same pattern as UpdateAccess; its copies are ByRef, so refreshed data
     ''' reaches the caller.
     ''' </summary>
     Public Function UpdateAvailability(ByVal AuditDescription As String,
