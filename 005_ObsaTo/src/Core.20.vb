@@ -52,7 +52,7 @@ Partial Public Class Core
                                 Dim bytes(1) As Byte
                                 bytes(0) = Convert.ToByte(CStr(sSecondByte(0)), 16) * CByte(16) + Convert.ToByte(CStr(sSecondByte(1)), 16)
                                 bytes(1) = Convert.ToByte(CStr(sFirstByte(0)), 16) * CByte(16) + Convert.ToByte(CStr(sFirstByte(1)), 16)
-                                s.Append(System.Text.Encoding.Unicode.GetString(bytes))
+                                s.Append(ChrW(CInt(bytes(1)) * 256 + bytes(0)))
                             Else
                                 s.Append(ProcessEscapedStringValue(outLastCharRead))
                             End If
@@ -98,10 +98,10 @@ Partial Public Class Core
                                     If SchemaItem.FieldInfo.FieldType.IsEnum Then
                                         originalvalue = Convert.ToInt32(s.ToString)
                                     Else
-                                        ' Convert.ChangeType parses with the current culture's
+                                        ' Convert.ChangeType parses with the invariant culture's
                                         ' number format. Values that don't fit the field type
                                         ' throw an OverflowException.
-                                        originalvalue = Convert.ChangeType(s.ToString, SchemaItem.FieldInfo.FieldType)
+                                        originalvalue = Convert.ChangeType(s.ToString, SchemaItem.FieldInfo.FieldType, Globalization.CultureInfo.InvariantCulture)
                                     End If
 
                                     SchemaItem.SetValue(intoObject, originalvalue)
