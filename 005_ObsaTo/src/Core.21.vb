@@ -250,7 +250,28 @@ Partial Public Class Core
                         oBuilder = New StringBuilder()
                         oBuilder.Append(CChar(outLastCharRead))
 
-                    Case "T", "F"
+                    Case "T"
+                        ' either true or Timestamp(seconds, increment)
+                        oBuilder = New StringBuilder()
+                        oBuilder.Append(CChar(outLastCharRead))
+                        outLastCharRead = ReadUnicode(FromStream)
+                        If outLastCharRead Is Nothing Then Throw New Exception("Invalid JSON: Unexpected end of value")
+                        If UCase(CChar(outLastCharRead)) = "I"c Then
+                            ' check for "TIMESTAMP("
+                            For i = 2 To START_TIMESTAMP.Length - 1
+                                outLastCharRead = ReadUnicode(FromStream)
+                                If outLastCharRead Is Nothing OrElse UCase(CChar(outLastCharRead)) <> START_TIMESTAMP.Substring(i, 1) Then
+                                    Throw New Exception("Invalid JSON: Unexpected value '" & CStr(outLastCharRead) & "'")
+                                End If
+                            Next
+                            oValueType = JSONValue.Type.TIMESTAMP
+                            oBuilder = New StringBuilder()
+                        Else
+                            oValueType = JSONValue.Type.BOOLEAN
+                            oBuilder.Append(CChar(outLastCharRead))
+                        End If
+
+                    Case "F"
                         oValueType = JSONValue.Type.BOOLEAN
                         oBuilder = New StringBuilder()
                         oBuilder.Append(CChar(outLastCharRead))
@@ -370,14 +391,15 @@ CONTINUE_WHILE:
                         Return
                     End If
 
-                    ' The first item decides for the whole array. If it starts with '{', every
-                    ' item is parsed as an object.
+                    ' If the first item starts with '{', every item is parsed as an object.
                     bArrayContainsObjects = (CStr(outLastCharRead.Value) = "{")
                     bIsFirstItem = False
                 End If
 
-                If bArrayContainsObjects Then
+                If bArrayContainsObjects OrElse CStr(outLastCharRead.Value) = "{" Then
                     RecurseJSONObject(Schema, SchemaItem, Path, True, FromStream, outLastCharRead, Nothing, Nothing, False)
+                ElseIf CStr(outLastCharRead.Value) = "[" Then
+                    RecurseJSONArray(Schema, SchemaItem, Path, FromStream, outLastCharRead, Nothing, Nothing, False)
                 Else
                     ' True for FirstCharAlreadyRead because the step above has already read the
                     ' item's first character.
