@@ -422,7 +422,7 @@ ContinueRecursing:
 			If APIDictionaryList.KeyTypeCode = TypeCode.Object Then
 				at = APIDictionaryList.CreateKey
 				If PerformClone Then atc = APIDictionaryList.CreateKey
-				RecurseJSONValue(Schema, Schema.GetSchema(Path & "\" & APIDictionaryList.KeyName), Path & "\" & APIDictionaryList.KeyType.Name & "\" & APIDictionaryList.KeyName, FromStream, outLastCharRead, at, atc, PerformClone)
+				RecurseJSONValue(Schema, Schema.GetSchema(Path & "\" & APIDictionaryList.KeyName), Path & "\" & APIDictionaryList.KeyName, FromStream, outLastCharRead, at, atc, PerformClone)
 			Else
 				at = RecurseJSONValue(FromStream, outLastCharRead, False, False)
 				' Scalar keys are shared by both results. Only object keys are built twice.

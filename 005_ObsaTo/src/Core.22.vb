@@ -140,7 +140,7 @@ Partial Public Class Core
             FieldNames = DoGetNodeSBSchema(Path, sch, Type)
         Else
             FieldNames = DoGetNodeSBSchema(Path, sch, Type.BaseType)
-            FieldNames.AddRange(DoGetNodeSBSchema(Path, sch, Type))
+            FieldNames.AddRange(DoGetNodeSBSchema(Path, sch, Type).Where(Function(n) Not FieldNames.Contains(n)).ToList())
         End If
 
         Dim ExistingNode As clsSBSchema.SchemaItem = Nothing
@@ -235,13 +235,13 @@ Partial Public Class Core
                                 End If
                             Next
 
-                            ' The key schema is registered under the key field name, but a class
-                            ' key's own fields are registered under KeyTypeName\KeyName.
+                            ' The key schema and a class key's own fields are both registered
+                            ' under the key field name.
                             outSchema.Add(Path & "\" & fld.Name & "\" & .KeyName, New clsSBSchema.SchemaItem(.KeyType))
                             If .KeyTypeCode = TypeCode.Object Then
                                 .KeyConstructor = .KeyType.GetConstructor(System.Type.EmptyTypes)
                                 If .KeyConstructor Is Nothing Then Throw New Exception("Unable to deserialise class '" & .KeyType.Name & "' as it does not have a parameterless constructor.")
-                                GetNodeSBSchema(Path:=Path & "\" & fld.Name & "\" & .KeyType.Name & "\" & .KeyName, sch:=outSchema, Type:=.KeyType)
+                                GetNodeSBSchema(Path:=Path & "\" & fld.Name & "\" & .KeyName, sch:=outSchema, Type:=.KeyType)
                             End If
 
                             .ValueTypeCode = System.Type.GetTypeCode(.ValueType)
@@ -258,8 +258,8 @@ Partial Public Class Core
                                     If .ValueItemTypeCode = TypeCode.Object Then
                                         .ValueItemConstructor = .ValueItemType.GetConstructor(System.Type.EmptyTypes)
                                         If .ValueItemConstructor Is Nothing Then Throw New Exception("Unable to deserialise class '" & .ValueItemType.Name & "' as it does not have a parameterless constructor.")
+                                        GetNodeSBSchema(Path:=Path & "\" & fld.Name & "\" & .ValueType.Name & "\Items", sch:=outSchema, Type:=.ValueItemType)
                                     End If
-                                    GetNodeSBSchema(Path:=Path & "\" & fld.Name & "\" & .ValueType.Name & "\Items", sch:=outSchema, Type:=.ValueItemType)
                                 Else
                                     GetNodeSBSchema(Path:=Path & "\" & fld.Name & "\" & .ValueType.Name, sch:=outSchema, Type:=.ValueType)
                                 End If
