@@ -41,7 +41,7 @@ Partial Public Class Core
       End Select
 
       'get current type information
-      Dim Fields() As Reflection.FieldInfo = ObjectType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public)
+      Dim Fields() As Reflection.FieldInfo = ObjectType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
       Dim lCurrValue As Object
       Dim lEmptyValue As Object
 
@@ -154,7 +154,7 @@ Partial Public Class Core
       Next
 
       'get current type information
-      Dim Properties() As Reflection.PropertyInfo = ObjectType.GetProperties(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public)
+      Dim Properties() As Reflection.PropertyInfo = ObjectType.GetProperties(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
 
       For Each PropertyInfo As Reflection.PropertyInfo In Properties
 
@@ -164,8 +164,8 @@ Partial Public Class Core
           If PropertyInfo.GetCustomAttributes(GetType(APINonSerialisedAttribute), False).Count = 0 Then
             If Array.Exists(DoNotSerialiseFieldNames, Function(Value As String) Value = PropertyInfo.Name) = False Then
 
-              lCurrValue = ObjectType.GetProperty(PropertyInfo.Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(ToSerialise, Nothing)
-              lEmptyValue = If(EmptyObject Is Nothing, Nothing, ObjectType.GetProperty(PropertyInfo.Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(EmptyObject, Nothing))
+              lCurrValue = PropertyInfo.GetValue(ToSerialise, Nothing)
+              lEmptyValue = If(EmptyObject Is Nothing, Nothing, PropertyInfo.GetValue(EmptyObject, Nothing))
 
               If lCurrValue IsNot Nothing Then
                 If TypeOf lCurrValue Is IAPIMongoList OrElse TypeOf lCurrValue Is IAPICustomMongoList Then
@@ -576,7 +576,7 @@ Partial Public Class Core
             AddJSONPair(ForMongoDB, lOuterSerialisation, "Value", lValueSerialisation)
             lSerialisation &= If(lSerialisation = "", "", ",") & "{" & lOuterSerialisation & "}"
           Else
-            lSerialisation &= If(lSerialisation = "", "", ",") & "{" & lOuterSerialisation & "," & lValueSerialisation & "}"
+            lSerialisation &= If(lSerialisation = "", "", ",") & "{" & lOuterSerialisation & If(lValueSerialisation = "", "", ",") & lValueSerialisation & "}"
           End If
         End If
       End If
