@@ -30,7 +30,9 @@ Partial Public Class Core
     'Serialise each item in collection
     Dim EmptyObject As Object = Nothing
     For iItemIndex As Integer = 0 To itemCount - 1
-      If HasPrimitiveTypeArg Then
+      If HasPrimitiveTypeArg AndAlso TryCast(ToSerialise, ICollection)(iItemIndex) Is Nothing AndAlso GenArguments(0) Is GetType(String) Then
+        Buf &= If(Buf = "", "", ",") & """"""
+      ElseIf HasPrimitiveTypeArg Then
         Buf &= If(Buf = "", "", ",") & FormatJSONValueForOutput(ForMongoDB, TryCast(ToSerialise, ICollection)(iItemIndex))
       Else
         Dim SubBuf As String = ""
@@ -103,6 +105,8 @@ Partial Public Class Core
         End If
       Next
       Return """" & sTemp & """"
+    ElseIf TypeOf Value Is Double OrElse TypeOf Value Is Single OrElse TypeOf Value Is Decimal Then
+      Return Convert.ToString(Value, Globalization.CultureInfo.InvariantCulture)
     Else
       Return CStr(Value)
     End If
