@@ -52,19 +52,25 @@ Partial Public Class Core
         lRequestHeaders.Add("x-api-date: " & sDateString)
 
         Dim sPostXML As String = JSONSerialise(Query)
+        Dim btCompressed() As Byte = Nothing
         If RequestType = Core.RequestType.POST Then
             Try
                 Dim btPostXML() As Byte = System.Text.Encoding.UTF8.GetBytes(sPostXML)
-                Using oCompStream As New System.IO.Compression.GZipStream(oHttpRequest.GetRequestStream(), IO.Compression.CompressionMode.Compress)
-                    oCompStream.Write(btPostXML, 0, btPostXML.Length)
+                Using oMemStream As New MemoryStream()
+                    Using oCompStream As New System.IO.Compression.GZipStream(oMemStream, IO.Compression.CompressionMode.Compress)
+                        oCompStream.Write(btPostXML, 0, btPostXML.Length)
+                    End Using
+                    btCompressed = oMemStream.ToArray
                 End Using
             Catch ex As Exception
                 outResponse = ex.Message
                 Return False
             End Try
 
+            lRequestHeaders.Add("Content-Encoding: gzip")
             lRequestHeaders.Add("Content-Type: application/json")
             oHttpRequest.ContentType = "application/json"
+            oHttpRequest.ContentLength = btCompressed.Length
             lRequestHeaders.Add("Content-Length: " & oHttpRequest.ContentLength)
         End If
 
@@ -89,6 +95,17 @@ Partial Public Class Core
                                                                 "/" & API_VERSION & "/" & sEndPoint,
                                                                 qs,
                                                                 sResponseStatus))
+
+        If btCompressed IsNot Nothing Then
+            Try
+                Using oReqStream As Stream = oHttpRequest.GetRequestStream()
+                    oReqStream.Write(btCompressed, 0, btCompressed.Length)
+                End Using
+            Catch ex As Exception
+                outResponse = ex.Message
+                Return False
+            End Try
+        End If
 
         Dim oHTTPResponse As WebResponse = Nothing
         Try
@@ -286,11 +303,15 @@ Partial Public Class Core
         outResponse = ""
 
         Dim sPostXML As String = JSONSerialise(Query)
+        Dim btCompressed() As Byte = Nothing
         If RequestType = Core.RequestType.POST Then
             Try
                 Dim btPostXML() As Byte = System.Text.Encoding.UTF8.GetBytes(sPostXML)
-                Using oCompStream As New System.IO.Compression.GZipStream(oHttpRequest.GetRequestStream(), IO.Compression.CompressionMode.Compress)
-                    oCompStream.Write(btPostXML, 0, btPostXML.Length)
+                Using oMemStream As New MemoryStream()
+                    Using oCompStream As New System.IO.Compression.GZipStream(oMemStream, IO.Compression.CompressionMode.Compress)
+                        oCompStream.Write(btPostXML, 0, btPostXML.Length)
+                    End Using
+                    btCompressed = oMemStream.ToArray
                 End Using
             Catch ex As Exception
                 outResponse = ex.Message
@@ -300,6 +321,7 @@ Partial Public Class Core
             lRequestHeaders.Add("Content-Encoding: gzip")
             lRequestHeaders.Add("Content-Type: application/json")
             oHttpRequest.ContentType = "application/json"
+            oHttpRequest.ContentLength = btCompressed.Length
             lRequestHeaders.Add("Content-Length: " & oHttpRequest.ContentLength)
         End If
 
@@ -328,6 +350,17 @@ Partial Public Class Core
                                                                 "/" & API_VERSION & "/" & sEndPoint,
                                                                 qs,
                                                                 ""))
+        End If
+
+        If btCompressed IsNot Nothing Then
+            Try
+                Using oReqStream As Stream = oHttpRequest.GetRequestStream()
+                    oReqStream.Write(btCompressed, 0, btCompressed.Length)
+                End Using
+            Catch ex As Exception
+                outResponse = ex.Message
+                Return False
+            End Try
         End If
 
         Dim tStartDownload As Date = Now

@@ -281,7 +281,7 @@ Public Class Server
                 Dim query As List(Of KeyValuePair(Of String, String)) = UrlParams.ToList
                 query.Sort(Function(x, y) x.Key.CompareTo(y.Key))
                 Dim queryText As String = String.Join(vbLf, query.Select(Function(p) p.Key & "=" & p.Value))
-                ' Core signs the Content-Length it reads back after writing the body.
+                ' Core signs the Content-Length it sets before writing the body; an unset length signs as -1.
                 For Each contentLength As String In {"-1", CStr(RawLength)}
                     Dim signed As List(Of String) = headers.ToList
                     If req.HttpMethod = "POST" Then signed.AddRange({"Content-Type: application/json", "Content-Length: " & contentLength})
