@@ -101,7 +101,7 @@ Partial Public Class Core
     rq.Accept = "gzip"
 
 
-    Dim sDateHeader As String = Format(Now.ToUniversalTime, "ddd, dd MMM yyyy HH:mm:ss") & " GMT"
+    Dim sDateHeader As String = Now.ToUniversalTime.ToString("ddd, dd MMM yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & " GMT"
     aHeaders.Add("x-api-date: " & sDateHeader)
     Select Case mUserType
       Case UserType.DEMO_CLIENT
@@ -117,21 +117,17 @@ Partial Public Class Core
     rq.AutomaticDecompression = DecompressionMethods.GZip
 
 
-    'Write the data up to the remote stream
-    Try
-      Using oReqStream As Stream = rq.GetRequestStream
-        If CompressRawData Then
-          Using oZip As New GZipStream(oReqStream, CompressionMode.Compress)
-            oZip.Write(RawData, 0, RawData.Length)
-          End Using
-        Else
-          oReqStream.Write(RawData, 0, RawData.Length)
-        End If
+    'Prepare the body so its length is known before the headers are set
+    Dim aBody As Byte() = RawData
+    If CompressRawData Then
+      Using oMem As New MemoryStream()
+        Using oZip As New GZipStream(oMem, CompressionMode.Compress)
+          oZip.Write(RawData, 0, RawData.Length)
+        End Using
+        aBody = oMem.ToArray()
       End Using
-    Catch ex As Exception
-      outResponse = ex.Message
-      Return False
-    End Try
+    End If
+    rq.ContentLength = aBody.Length
 
     aHeaders.Add("Content-Encoding: gzip")
     aHeaders.Add("Content-Type: application/json")
@@ -177,6 +173,16 @@ Partial Public Class Core
       ' header stands in for it.
       rq.Headers.Add("Authorization", GetAuthHeader(RequestType.POST, msAPIKey, msAPISecret, aHeaders, "/" & API_VERSION & "/" & sEndPointPlusClient, oQS, ""))
     End If
+
+    'Write the data up to the remote stream
+    Try
+      Using oReqStream As Stream = rq.GetRequestStream
+        oReqStream.Write(aBody, 0, aBody.Length)
+      End Using
+    Catch ex As Exception
+      outResponse = ex.Message
+      Return False
+    End Try
 
     'Execute
     Dim rs As WebResponse = Nothing
