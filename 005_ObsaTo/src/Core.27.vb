@@ -292,7 +292,7 @@ Partial Public Class Core
                 FirstValue = Activator.CreateInstance(NewVal(0).GetType)
             End If
             For Newi = 0 To NewVal.Count - 1
-                If Mongo_IdTypeCode Is Nothing Then
+                If Mongo_IdTypeCode Is Nothing AndAlso Not NewVal(Newi).Mongo_Id Is Nothing Then
                     Mongo_IdTypeCode = Type.GetTypeCode(NewVal(Newi).Mongo_Id.GetType)
                 End If
                 ' A new member counts as new only when its ID is Nothing or formats to the null
