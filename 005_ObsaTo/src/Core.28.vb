@@ -300,7 +300,7 @@ Partial Public Class Core
   ''' </summary>
   Private Function NullJSONVal(ForTypeCode As TypeCode) As String
     Select Case ForTypeCode
-      Case TypeCode.String : Return """"
+      Case TypeCode.String : Return """"""
       Case TypeCode.DateTime : Return "ISODate(""" & GetISODateString(Nothing) & """)"
       Case TypeCode.Object : Return "{}"
       Case TypeCode.Int64 : Return "NumberLong(0)"
