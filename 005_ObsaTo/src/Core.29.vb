@@ -67,7 +67,9 @@ Partial Public Class Core
               SchemaItem2 = Schema.GetSchema(Path2)
 
               If SchemaItem2 Is Nothing Then
+#If DEBUG Then
                 Stop
+#End If
               End If
 
               If SchemaItem2 IsNot Nothing AndAlso SchemaItem2.APIChange Then
@@ -405,7 +407,7 @@ Partial Public Class Core
 
           ' Temporary ids are negative positions in the list as it stands after removals. For
           ' example, the third remaining item gets -3.
-          sb.Append((If(sb.Length = 0, "", ",")) & "{""API_ID"":-" & CStr(i + 1) & "," & sb2.ToString & "}")
+          sb.Append((If(sb.Length = 0, "", ",")) & "{""API_ID"":-" & CStr(i + 1) & (If(sb2.Length = 0, "", ",")) & sb2.ToString & "}")
         End If
       Next
     End If
