@@ -201,7 +201,8 @@ Partial Public Class Core
     Dim result As FlareAPIKey = Nothing
     ' The key is read in a second call, as the provisioning call returns only its status.
     If Not SendAPIQuery(RequestType.GET, "", Client, "FlareHR", result, New Query("Live", Not UseFlareSandbox), outError, "", Nothing, Nothing) Then Return False
-    Return result.Error <> ""
+    If result.Error = "" Then SetFlareDetails(Client, result)
+    Return True
   End Function
   Public Function CheckFlareProvisioningStatus(UseFlareSandbox As Boolean, Client As String, ByRef outStillProvisioning As Boolean, ByRef outProvisioningStatus As String, ByRef outError As String) As Boolean
     Dim result As FlareAPIKey = Nothing
@@ -259,7 +260,8 @@ Partial Public Class Core
     Dim json As JSONParser.JSONObject = Nothing
     Try
       json = ConvertToJSONObject(Resp)
-    Catch
+    Catch ex As Exception
+      outError = ex.Message
       Return False
     End Try
     ' A missing subscriptionStatus gives ""; any status other than "Succeeded" is passed back as
@@ -305,7 +307,8 @@ Partial Public Class Core
       ' two characters makes Substring throw before this point.
       Try
         json = ConvertToJSONObject(Resp)
-      Catch
+      Catch ex As Exception
+        outError = ex.Message
         Return False
       End Try
       If json IsNot Nothing Then
@@ -336,10 +339,13 @@ Partial Public Class Core
     Dim Tries As Integer
     ' The fetch runs before the Tries check, so it is tried up to four times with three 500 ms
     ' pauses, about 1.5 s of waiting in all.
-    While Not GetResponseFromFlare(Client, UseFlareSandbox, "Employees/" & outFlareEmployeeId & "/PayrollDetails", Resp, outError, "") AndAlso Tries < 3
+    Dim Fetched As Boolean = GetResponseFromFlare(Client, UseFlareSandbox, "Employees/" & outFlareEmployeeId & "/PayrollDetails", Resp, outError, "")
+    While Not Fetched AndAlso Tries < 3
       Threading.Thread.Sleep(500)
       Tries += 1
+      Fetched = GetResponseFromFlare(Client, UseFlareSandbox, "Employees/" & outFlareEmployeeId & "/PayrollDetails", Resp, outError, "")
     End While
+    If Not Fetched Then Return False
     pg = JSONDeserialise(Of EmployeePayrollDetails)(Resp)
 
     'Send EmploymentBasis to Flare to change "Details (CONTINUOUS)" to "Details (Completed)"
