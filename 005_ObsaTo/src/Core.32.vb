@@ -33,7 +33,7 @@ Partial Public Class Core
                             Case TypeCode.Boolean : Return CType(Convert.ChangeType(False, GetType(TValue)), TValue)
                             Case TypeCode.DateTime : Return CType(Convert.ChangeType(New Date, GetType(TValue)), TValue)
                             Case TypeCode.String : Return CType(Convert.ChangeType("", GetType(TValue)), TValue)
-                            Case TypeCode.Byte, TypeCode.Decimal, TypeCode.Double, TypeCode.Int16, TypeCode.Int32, TypeCode.Int64, TypeCode.SByte, TypeCode.Single, TypeCode.UInt16, TypeCode.UInt32, TypeCode.UInt64 : Return CType(Convert.ChangeType(0, GetType(TValue)), TValue)
+                            Case TypeCode.Byte, TypeCode.Decimal, TypeCode.Double, TypeCode.Int16, TypeCode.Int32, TypeCode.Int64, TypeCode.SByte, TypeCode.Single, TypeCode.UInt16, TypeCode.UInt32, TypeCode.UInt64 : Return Nothing
                             Case TypeCode.Empty, TypeCode.DBNull, TypeCode.Char : Return Nothing
                             Case TypeCode.Object
                                 ' The new instance is stored before it is returned, so changes
@@ -115,7 +115,7 @@ Partial Public Class Core
             ' so each line costs O(n).
             For I As Integer = 0 To 99
                 If I = mItems.Count Then Return ReturnValue
-                ReturnValue = ReturnValue + vbCrLf + "    (" + mItems.Keys(I).ToString + "): " + mItems(mItems.Keys(I)).ToString
+                ReturnValue = ReturnValue + vbCrLf + "    (" + mItems.Keys(I).ToString + "): " + If(mItems(mItems.Keys(I)) Is Nothing, "", mItems(mItems.Keys(I)).ToString)
             Next
 
             ' The marker is appended without a line break, so it ends up on the same line as the
