@@ -835,6 +835,9 @@ Partial Public Class Core
                 ElseIf FieldInfo.FieldType.IsValueType Then
                     ' If obj is a boxed struct, FieldInfo.SetValue writes into that box. obj is
                     ' then pointed back at the box so the caller gets the updated struct.
+                    ' An enum field takes its value converted to the enum type, whatever integral
+                    ' type the value was boxed as.
+                    If FieldInfo.FieldType.IsEnum Then value = [Enum].ToObject(FieldInfo.FieldType, Convert.ToInt64(value))
                     Dim vt = TryCast(obj, ValueType)
                     If vt Is Nothing Then
                         mSetter(obj, value)
@@ -865,6 +868,7 @@ Partial Public Class Core
             End Function
 
             Public Overrides Function ToString() As String
+                If APIType = APIType.Root Then Return RootType.ToString
                 Return FieldInfo.ToString
             End Function
 
