@@ -431,7 +431,7 @@ Partial Public Class Core
                 ' Dept: Kitchen", while Department alone gives "Dept: Kitchen".
                 Dim sRole As String = If(Role = "", "", "Role: " & Role)
                 Dim sDept As String = If(Department = "", "", "Dept: " & Department)
-                Dim sDeptRole As String = sRole & If(sRole = "", sDept, " " & sDept)
+                Dim sDeptRole As String = sRole & If(sRole = "" OrElse sDept = "", sDept, " " & sDept)
                 Return Format(StartTime, "d/M/yy HH:mm") & " - " & Format(EndTime, "d/M/yy HH:mm") & If(sDeptRole = "", "", " " & sDeptRole)
             End Function
         End Class
