@@ -152,6 +152,7 @@ Partial Public Class Core
     End Function
 
     Public Function HR_WebServer_Only_StoreSignedContractForCounterSignature(UserType As UserType, SentContractId As Long, SignedPDFBytes() As Byte, ByRef Callback As Progress, ByRef outError As String) As Boolean
+        If mbDoNotChangeDataOnServer Then Return True
         If SentContractId <= 0 Then
             outError = "Invalid Sent Contract Id #" & SentContractId
             Return False
