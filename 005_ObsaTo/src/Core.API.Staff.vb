@@ -352,7 +352,7 @@ Partial Public Class Core
         For i = 0 To ResultWrapper.Warnings.Count - 1
             outWarnings.Add(ResultWrapper.Warnings(i))
         Next
-        If RefreshLocalCopy.DoRefresh Then
+        If resp AndAlso RefreshLocalCopy.DoRefresh Then
             If Not ResultWrapper.ReadItemFailed Then
                 If FASTER Then
                     ReplacementMembers = APIClone(Of StaffList)(ResultWrapper.ReadItem)
