@@ -55,11 +55,11 @@ Partial Public Class Core
 
 			' The schema is built once per type name and cached. The lock covers only the lookup
 			' and build; the clone itself runs outside it.
-			If Not Schemas.TryGetValue(GetType(T).Name, Schema) Then
+			If Not Schemas.TryGetValue(GetType(T).AssemblyQualifiedName, Schema) Then
 				Schema = New clsSBSchema
 				Schema.AddRoot(Of T)()
 				GetNodeSBSchema(GetType(T).Name, Schema, GetType(T))
-				Schemas.Add(GetType(T).Name, Schema)
+				Schemas.Add(GetType(T).AssemblyQualifiedName, Schema)
 			End If
 
 		End SyncLock
@@ -135,9 +135,9 @@ Partial Public Class Core
 
 									' CloneArray gets the parent objects, not the field values,
 									' and writes into the array that intoObject's field already
-									' holds. That array must exist and be at least as long as the
-									' source array, so New T has to allocate it. The source array
-									' must not be Nothing, because its Length is read.
+									' holds, or into a new array when that one is missing or
+									' shorter than the source array. A Nothing source array is
+									' skipped.
 									CloneArray(Schema, SchemaField, Path & "\" & Node.Fields(var), objToClone, intoObject, outExtraClone, PerformExtraClone)
 
 								ElseIf SchemaField.FieldInfo.FieldType.IsValueType Then
@@ -209,11 +209,20 @@ Partial Public Class Core
 	Private Shared Sub CloneArray(ByVal Schema As clsSBSchema, ByVal SchemaItem As clsSBSchema.SchemaItem, ByVal Path As String, ByVal objToClone As Object, ByRef intoObject As Object, ByRef outExtraClone As Object, ByVal PerformExtraClone As Boolean)
 
 		Dim ValueToClone As Object = SchemaItem.GetValue(objToClone)
+		If ValueToClone Is Nothing Then Exit Sub
 		Dim ValueIntoObject As Object = SchemaItem.GetValue(intoObject)
+		If ValueIntoObject Is Nothing OrElse ValueIntoObject.Length < ValueToClone.Length Then
+			ValueIntoObject = Array.CreateInstance(SchemaItem.Array.ItemType, ValueToClone.Length)
+			SchemaItem.SetValue(intoObject, ValueIntoObject)
+		End If
 
 		Dim ValueIntoObjectExtra As Object = Nothing
 		If PerformExtraClone Then
 			ValueIntoObjectExtra = SchemaItem.GetValue(outExtraClone)
+			If ValueIntoObjectExtra Is Nothing OrElse ValueIntoObjectExtra.Length < ValueToClone.Length Then
+				ValueIntoObjectExtra = Array.CreateInstance(SchemaItem.Array.ItemType, ValueToClone.Length)
+				SchemaItem.SetValue(outExtraClone, ValueIntoObjectExtra)
+			End If
 		End If
 
 		With SchemaItem.Array
