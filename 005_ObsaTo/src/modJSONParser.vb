@@ -174,8 +174,8 @@ Public Module modJSONParser
                     'Read as JSONArray into retValue and exit
                     Dim retValue As JSONParser.JSONArray = RecurseJSONArray(Stream, nextChar)
 
-                    ' RecurseJSONArray hands back the char right after ']' without skipping
-                    ' whitespace, so whitespace is consumed here before trailing data is rejected.
+                    ' RecurseJSONArray hands back the first non-whitespace char after ']', or
+                    ' Nothing at the end of data, so any char present is trailing data and throws.
                     While nextChar.HasValue
                         Select Case nextChar.Value
                             Case " ", vbTab, vbCr, vbLf
@@ -218,10 +218,10 @@ Public Module modJSONParser
 
     'Generates a JSON string from a JSONObject
     Private Sub StringFromJSONObject(JSONObject As JSONParser.JSONObject, ByRef sBuilder As Text.StringBuilder)
-        sBuilder.Append("{")
         If JSONObject Is Nothing Then
             sBuilder.Append("null")
         Else
+            sBuilder.Append("{")
             ' Pairs are separated by commas, with no trailing comma.
             For i As Integer = 0 To JSONObject.Count - 1
                 sBuilder.Append(EscapeJSONStringName(JSONObject(i).Name) & ":")
@@ -229,8 +229,8 @@ Public Module modJSONParser
 
                 If i < JSONObject.Count - 1 Then sBuilder.Append(",")
             Next
+            sBuilder.Append("}")
         End If
-        sBuilder.Append("}")
     End Sub
 
     'Generates a JSON string from a JSONPair
@@ -322,9 +322,10 @@ Public Module modJSONParser
             End If
         Next
 
-        ' Names go out bare, in shell style, unless they hold a dot or a space: a.b is written
-        ' "a.b" while ab stays ab.
-        If retValue.Contains(".") OrElse retValue.Contains(" ") Then
+        ' Names go out bare, in shell style, unless they are empty or hold a dot, a space, a
+        ' colon, a brace or a bracket: a.b is written "a.b" while ab stays ab.
+        If retValue.Length = 0 OrElse retValue.Contains(".") OrElse retValue.Contains(" ") OrElse retValue.Contains(":") OrElse
+           retValue.Contains("{") OrElse retValue.Contains("}") OrElse retValue.Contains("[") OrElse retValue.Contains("]") Then
             retValue = """" & retValue & """"
         End If
 
@@ -523,7 +524,17 @@ Public Module modJSONParser
                 End Select
             ElseIf isEscapeChar Then
                 'Add the escaped value
-                nameBuilder.Append(ProcessEscapedStringValue(readChar.Value))
+                If readChar.Value = "u" Then
+                    Dim hexText As String = ""
+                    For i As Integer = 1 To 4
+                        Dim hexChar As System.Nullable(Of Char) = ReadUnicode(FromStream)
+                        If hexChar.HasValue = False Then Throw New Exception("Invalid JSON: Unexpected end of data")
+                        hexText &= hexChar.Value
+                    Next
+                    nameBuilder.Append(ChrW(Convert.ToInt32(hexText, 16)))
+                Else
+                    nameBuilder.Append(ProcessEscapedStringValue(readChar.Value))
+                End If
                 isEscapeChar = False
             Else
                 'We are reading the name
@@ -873,7 +884,7 @@ Public Module modJSONParser
                                 Case ")"
                                     'End of value
                                     'Skip past the terminating character
-                                    outNextChar = ReadUnicode(FromStream)
+                                    outNextChar = SkipWhitespace(FromStream, ReadUnicode(FromStream))
 
                                     'Convert string to date
                                     Dim timeStamp As New DateTime(1970, 1, 1)
@@ -995,10 +1006,31 @@ Public Module modJSONParser
 
                     ' Type letters are compared uppercased, so true, TRUE and True all start a
                     ' keyword.
-                    Case "T", "F"
+                    Case "F"
                         vtype = JSONParser.JSONValue.Type.BOOLEAN
                         sBuilder = New Text.StringBuilder
                         sBuilder.Append(readChar)
+                        typeDetermined = True
+
+                    Case "T"
+                        'Could be true or a Timestamp()
+                        sBuilder = New Text.StringBuilder
+                        sBuilder.Append(readChar)
+                        readChar = ReadUnicode(FromStream)
+                        If readChar.HasValue = False Then Throw New Exception("Invalid JSON: Unterminated value")
+                        If UCase(readChar.Value) = "I" Then
+                            For i As Integer = 2 To "TIMESTAMP(".Length - 1
+                                readChar = ReadUnicode(FromStream)
+                                If readChar.HasValue = False OrElse UCase(readChar.Value) <> "TIMESTAMP(".Substring(i, 1) Then
+                                    Throw New Exception("Invalid JSON: Unexpected value '" & readChar & "'")
+                                End If
+                            Next
+                            vtype = JSONParser.JSONValue.Type.TIMESTAMP
+                            sBuilder = New Text.StringBuilder
+                        Else
+                            vtype = JSONParser.JSONValue.Type.BOOLEAN
+                            sBuilder.Append(readChar.Value)
+                        End If
                         typeDetermined = True
 
                     Case "O"
@@ -1079,8 +1111,8 @@ Public Module modJSONParser
     End Function
 
     ''' <summary>
-    ''' Called with the stream just past '['. Unlike the object reader, the char right after ']' is
-    ''' handed back without skipping whitespace, so outNextChar may be whitespace.
+    ''' Called with the stream just past '['. Like the object reader, sets outNextChar to the first
+    ''' non-whitespace char after ']', or Nothing at the end of data.
     ''' </summary>
     Private Function RecurseJSONArray(FromStream As IO.Stream, ByRef outNextChar As System.Nullable(Of Char)) As JSONParser.JSONArray
         Dim retVals As New JSONParser.JSONArray
@@ -1094,7 +1126,7 @@ Public Module modJSONParser
             ' also accepts a trailing comma as in [1,].
             If thisValue Is Nothing Then
                 'End of array
-                outNextChar = ReadUnicode(FromStream)
+                outNextChar = SkipWhitespace(FromStream, ReadUnicode(FromStream))
 
                 Return retVals
             Else
@@ -1105,12 +1137,19 @@ Public Module modJSONParser
 
         ' Any delimiter other than ',' ends the loop; only ']' is valid.
         If nextChar = "]" Then
-            outNextChar = ReadUnicode(FromStream)
+            outNextChar = SkipWhitespace(FromStream, ReadUnicode(FromStream))
 
             Return retVals
         Else
             Throw New Exception("Invalid JSON: Expected ',' or ']' but found '" & nextChar & "' instead")
         End If
+    End Function
+
+    Private Function SkipWhitespace(FromStream As IO.Stream, Current As System.Nullable(Of Char)) As System.Nullable(Of Char)
+        While Current.HasValue AndAlso {" ", vbTab, vbCr, vbLf}.Contains(Current.Value)
+            Current = ReadUnicode(FromStream)
+        End While
+        Return Current
     End Function
 
     Private Function ProcessEscapedStringValue(Value As Char) As Char
