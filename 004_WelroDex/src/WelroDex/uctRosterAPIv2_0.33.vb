@@ -86,6 +86,12 @@ Partial Friend Class uctRosterAPIv2_0
                     GetShiftControlParent().Controls.Remove(mlblDate(iShiftIndex))
                     GetShiftControlParent().Controls.Remove(mlblShiftHours(iShiftIndex))
                     GetShiftControlParent().Controls.Remove(mlblShiftCost(iShiftIndex))
+                    mbtnQualifications(iShiftIndex)?.Dispose()
+                    mbtnStaff(iShiftIndex)?.Dispose()
+                    mroShift(iShiftIndex)?.Dispose()
+                    mlblDate(iShiftIndex)?.Dispose()
+                    mlblShiftHours(iShiftIndex)?.Dispose()
+                    mlblShiftCost(iShiftIndex)?.Dispose()
                 Next
 
                 ReDim Preserve mbtnStaff(SHIFT_SELECTOR_COUNT - 1)
