@@ -51,7 +51,15 @@ Namespace WelroDex
             pnlStaffCount.BringToFront()
             ' Clearing drops strips and labels from an earlier layout, because
             ' setupStaffHourStrips adds new ones without clearing; the button is re-added below.
+            ' Those strips and department labels are disposed; the controls held in fields are reused.
+            Dim oldControls(pnlStaffCount.Controls.Count - 1) As Control
+            pnlStaffCount.Controls.CopyTo(oldControls, 0)
             pnlStaffCount.Controls.Clear()
+            For Each oldControl As Control In oldControls
+                If Array.IndexOf(New Control() {btnExpandStaffStrip, chkShowRatio, lblStaff, lblNewLookStaffBorder, _totalHoursLabel}, oldControl) < 0 Then
+                    oldControl.Dispose()
+                End If
+            Next
 
             btnExpandStaffStrip.Text = convertUnicodeToString(CStr(LookupByIndex(1005716)))
             btnExpandStaffStrip.Font = New Font(btnExpandStaffStrip.Font.Name, 5)
