@@ -48,7 +48,7 @@ Partial Public Class Core
 
         lRequestHeaders.Add("API_KEY: " & msAPIKey)
 
-        Dim sDateString As String = Format(Now.ToUniversalTime, "ddd, dd MMM yyyy HH:mm:ss") & " GMT"
+        Dim sDateString As String = Now.ToUniversalTime.ToString("ddd, dd MMM yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & " GMT"
         lRequestHeaders.Add("x-api-date: " & sDateString)
 
         Dim sPostXML As String = JSONSerialise(Query)
@@ -287,7 +287,7 @@ Partial Public Class Core
         lRequestHeaders.Add("Accept-Encoding: gzip")
         oHttpRequest.Accept = "gzip"
 
-        Dim sDateString As String = Format(Now.ToUniversalTime, "ddd, dd MMM yyyy HH:mm:ss") & " GMT"
+        Dim sDateString As String = Now.ToUniversalTime.ToString("ddd, dd MMM yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & " GMT"
         lRequestHeaders.Add("x-api-date: " & sDateString)
 
         Select Case mUserType
