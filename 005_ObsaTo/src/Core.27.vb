@@ -218,7 +218,7 @@ Partial Public Class Core
                     ' The placeholder ID is minus the member's position in the reduced list, plus
                     ' one. Members that are skipped still use up a position. For example,
                     ' remaining API_IDs [0, 7, 0] produce -1 and -3.
-                    output &= If(output = "", "", ",") & "{""API_ID"":-" & CStr(Newi + 1) & "," & tempoutput & "}"
+                    output &= If(output = "", "", ",") & "{""API_ID"":-" & CStr(Newi + 1) & If(tempoutput = "", "", ",") & tempoutput & "}"
                 End If
             Next
         End If
