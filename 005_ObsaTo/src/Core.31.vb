@@ -1044,7 +1044,7 @@ Partial Public Class Core
                 If i = mItems.Count Then Return s
                 ' Each ElementAtOrDefault walks the keys from the start. The dictionary lookup
                 ' then fetches the value for that key.
-                s &= vbCrLf & "    (" & mItems.Keys.ElementAtOrDefault(i).ToString & "): " & mItems.Item(mItems.Keys.ElementAtOrDefault(i)).ToString
+                s &= vbCrLf & "    (" & mItems.Keys.ElementAtOrDefault(i).ToString & "): " & If(mItems.Item(mItems.Keys.ElementAtOrDefault(i)) Is Nothing, "", mItems.Item(mItems.Keys.ElementAtOrDefault(i)).ToString)
             Next
             If mItems.Count > 100 Then
                 s &= "    < More... (The first 100 of " & mItems.Count & " items were displayed.) >"
