@@ -65,7 +65,7 @@ Namespace WelroDex
 
                 builder.AppendFormat("BEGIN:VEVENT{0}", Environment.NewLine)
                 builder.AppendFormat("UID:{0}{1}", UID, Environment.NewLine)
-                builder.AppendFormat("SUMMARY:{0}{1}", Summary, Environment.NewLine)
+                builder.AppendFormat("SUMMARY:{0}{1}", EscapeText(Summary), Environment.NewLine)
                 If Organizer <> "" Then
                     builder.AppendFormat("ORGANIZER;{0}{1}", Organizer, Environment.NewLine)
                 End If
