@@ -136,6 +136,7 @@ Namespace WelroDex
             Dim dprojWagesDaily As New List(Of Single)
             Dim dSpreadPerDay As Single = 0
             Dim dSpreadLastDay As Single
+            Dim dSpreadTotal As Single = CSng(_comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets)
             ' The per-day share is the amount divided by 7 or 14. For example, 100 weekly gives
             ' 14.2857 per day.
             If _comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets <> 0 Then
@@ -145,11 +146,12 @@ Namespace WelroDex
             ' Single rounding. With 100 weekly, 100 - 6 * 14.2857 = 14.2858. When the amount is 0,
             ' both values are 0.
             dSpreadLastDay = CSng(_comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets - dSpreadPerDay * IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
-            ' The per-day share and the last-day value are divided between departments. The week
-            ' total added below keeps the whole amount.
+            ' The per-day share, the last-day value and the week total added below are all
+            ' divided between departments.
             If mbSplitSales AndAlso sDepts.Count > 0 Then
                 dSpreadPerDay /= sDepts.Count
                 dSpreadLastDay /= sDepts.Count
+                dSpreadTotal /= sDepts.Count
             End If
             For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
                 Dim dSpread As Single = dSpreadPerDay
@@ -164,9 +166,9 @@ Namespace WelroDex
                 End If
             Next
             If DeptIndex = sDepts.Count Then
-                dprojWagesDaily.Add(DeptTotal(0) + _comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets)
+                dprojWagesDaily.Add(DeptTotal(0) + dSpreadTotal)
             Else
-                dprojWagesDaily.Add(DeptTotal(DeptIndex) + _comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets)
+                dprojWagesDaily.Add(DeptTotal(DeptIndex) + dSpreadTotal)
             End If
             _AddRow(True, DeptIndex * LINES_PER_DEPARTMENT + PROJ_WAGES_LINE_OFFSET, StringTable.StringTable.GetMessageText(522660), "", dForegroundColor, dBackgroundColor, dprojWagesDaily, dForegroundColor, dBackgroundColor, False, hideDollars)
 
@@ -273,10 +275,12 @@ Namespace WelroDex
                 End If
                 dprojSalesPerHour.Add(dPerHour)
             Next
-            ' The total is week sales divided by week hours, not a sum of the daily rates. It has
-            ' no zero check, so zero rostered hours gives Infinity, or NaN when sales are also
-            ' zero.
+            ' The total is week sales divided by week hours, not a sum of the daily rates. Zero
+            ' rostered hours gives 0, as with the daily values.
             dTotal = dprojSalesDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) / drosterHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)))
+            If drosterHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) = 0 Then
+                dTotal = 0
+            End If
             dprojSalesPerHour.Add(dTotal)
             _AddRow(True, DeptIndex * LINES_PER_DEPARTMENT + PROJ_SALES_PER_LABOUR_HOUR_LINE_OFFSET, StringTable.StringTable.GetMessageText(522492) & SALES_TXT & StringTable.StringTable.GetMessageText(522872), "", dForegroundColor, dBackgroundColor, dprojSalesPerHour, dForegroundColor, dBackgroundColor, False, False)
 
@@ -290,9 +294,11 @@ Namespace WelroDex
                 End If
                 dactualSalesPerHour.Add(dPerHour)
             Next
-            ' Zero actual hours in the week gives Infinity or NaN here, as with the projected
-            ' total.
+            ' Zero actual hours in the week gives 0 here, as with the projected total.
             dTotal = dactualSalesDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) / dactualHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)))
+            If dactualHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) = 0 Then
+                dTotal = 0
+            End If
             dactualSalesPerHour.Add(dTotal)
             _AddRow(True, DeptIndex * LINES_PER_DEPARTMENT + ACT_SALES_PER_LABOUR_HOUR_LINE_OFFSET, StringTable.StringTable.GetMessageText(522642) & SALES_TXT & StringTable.StringTable.GetMessageText(522872), "", dForegroundColor, dBackgroundColor, dactualSalesPerHour, dForegroundColor, dBackgroundColor, False, False)
 
