@@ -178,10 +178,10 @@ Namespace RosterPrinting2
                 End If
             Next
             If deptIndex <> departments.Count Then
-                ' The total column adds the whole spread amount, not the sum of the daily shares.
-                budgets.Add(budgetTotals(deptIndex) + _comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets)
+                ' The total column adds the sum of the daily shares, so the days add up to it.
+                budgets.Add(budgetTotals(deptIndex) + spreadPerDay * CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)) + spreadLastDay)
             Else
-                budgets.Add(budgetTotals(0) + _comodFiles.GlobalSettings.Roster.SpreadAmountAcrossBudgets)
+                budgets.Add(budgetTotals(0) + spreadPerDay * CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)) + spreadLastDay)
             End If
             ' This row and the wages row are the only ones passed salesPercentOnly.
             AddWageRow(owner, True, deptIndex * rowsPerDept + budgetRow, StringTable.StringTable.GetMessageText(522660), "", foreColour, backColour, budgets, foreColour, backColour, False, grid, salesPercentOnly)
