@@ -72,7 +72,7 @@ Partial Public Class Core
             Public Overrides Function ToString() As String
                 Dim NewText As String = If(Role = "", "", "Role: " & Role)
                 Dim DeptText As String = If(Department = "", "", "Dept: " & Department)
-                Dim RoleText As String = NewText & If(NewText = "", DeptText, " " & DeptText)
+                Dim RoleText As String = NewText & If(NewText = "" OrElse DeptText = "", DeptText, " " & DeptText)
                 Return Format(StartTime, "d/M/yy HH:mm") & " - " & Format(EndTime, "d/M/yy HH:mm") &
                     If(IsPH, " (PH)", "") & If(IsOT, " (OT)", "") &
                     If(RoleText = "", "", " " & RoleText)
