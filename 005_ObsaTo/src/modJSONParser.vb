@@ -14,9 +14,9 @@ Public Module modJSONParser
     <System.Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)> _
     Public Function ConvertToJSONString(JSONPair As JSONParser.JSONPair) As String
         Dim outString As String
-        ' Unlike StringFromJSONPair, the name here is not escaped and is quoted only when it holds
-        ' a dot.
-        If JSONPair.Name.Contains(".") Then
+        ' Unlike StringFromJSONPair, the name here is not escaped and is quoted only when it is
+        ' empty or holds a dot, a colon, a brace or a bracket.
+        If JSONPair.Name = "" OrElse JSONPair.Name.IndexOfAny(".:{}[]".ToCharArray) >= 0 Then
             outString = """" & JSONPair.Name & """" & ":" & ConvertToJSONString(JSONPair.Value)
         Else
             outString = JSONPair.Name & ":" & ConvertToJSONString(JSONPair.Value)
