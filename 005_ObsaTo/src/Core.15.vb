@@ -168,8 +168,8 @@ Partial Public Class Core
     If sDiff.Replace(" ", "") = "{}" Then
       ' If there are no changes then just read the rotations again
       If RefreshLocalCopies.DoRefresh = True Then
-        ' A refresh is done by re-reading the week, with 2000-01-01 given as both start and end.
-        Return GetRotations(Client, #1/1/2000#, #1/1/2000#, WeekNo, OrigRotation, UpdatedRotation, outError)
+        ' A refresh is done by re-reading the week with the updated rotation's own start and end dates.
+        Return GetRotations(Client, UpdatedRotation.StartDate, UpdatedRotation.EndDate, WeekNo, OrigRotation, UpdatedRotation, outError)
       Else
         Return True
       End If
