@@ -226,7 +226,7 @@ Partial Public Class Core
 					If idx > s.Length - 6 Then Exit While
 					Dim HexVal1 As Byte = Convert.ToByte(s.Substring(idx + 2, 2), 16)
 					Dim HexVal2 As Byte = Convert.ToByte(s.Substring(idx + 4, 2), 16)
-					s = s.Substring(0, idx) & System.Text.Encoding.Unicode.GetString(New Byte() {HexVal2, HexVal1}) & s.Substring(idx + 6)
+					s = s.Substring(0, idx) & ChrW(CInt(HexVal1) * 256 + HexVal2) & s.Substring(idx + 6)
 			End Select
 			FromIndex = idx + 1
 			idx = s.IndexOf("\", FromIndex)

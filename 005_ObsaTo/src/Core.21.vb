@@ -53,7 +53,7 @@ Partial Public Class Core
                                 Dim UnicodeBytes(1) As Byte
                                 UnicodeBytes(0) = Convert.ToByte(CStr(LSB(0)), 16) * Convert.ToByte(16) + Convert.ToByte(CStr(LSB(1)), 16)
                                 UnicodeBytes(1) = Convert.ToByte(CStr(MSB(0)), 16) * Convert.ToByte(16) + Convert.ToByte(CStr(MSB(1)), 16)
-                                oBuilder.Append(Encoding.Unicode.GetString(UnicodeBytes))
+                                oBuilder.Append(ChrW(CInt(UnicodeBytes(1)) * 256 + UnicodeBytes(0)))
                             Else
                                 oBuilder.Append(ProcessEscapedStringValue(CChar(outLastCharRead)))
                             End If
