@@ -369,7 +369,25 @@ Partial Public Class Core
                         '-- Unexpected
                         Throw New Exception("Invalid JSON: Unexpected value '" & CStr(outLastCharRead) & "'")
 
-                    Case "T", "F"
+                    Case "T"
+                        '-- Boolean value or Timestamp(seconds, increment)
+                        s = New StringBuilder
+                        s.Append(outLastCharRead)
+                        outLastCharRead = ReadUnicode(FromStream)
+                        If outLastCharRead Is Nothing Then Throw New Exception("Invalid JSON: Unexpected end of value at '" & CStr(outLastCharRead) & "'")
+                        If UCase(outLastCharRead.Value) = "I"c Then
+                            For i As Integer = 2 To START_TIMESTAMP.Length - 1
+                                outLastCharRead = ReadUnicode(FromStream)
+                                If outLastCharRead Is Nothing OrElse UCase(outLastCharRead.Value) <> START_TIMESTAMP.Substring(i, 1) Then Throw New Exception("Invalid JSON: Unexpected value '" & CStr(outLastCharRead) & "'")
+                            Next
+                            ValueType = JSONParser.JSONValue.Type.TIMESTAMP
+                            s = New StringBuilder
+                        Else
+                            ValueType = JSONParser.JSONValue.Type.BOOLEAN
+                            s.Append(outLastCharRead)
+                        End If
+
+                    Case "F"
                         '-- Boolean value
                         ValueType = JSONParser.JSONValue.Type.BOOLEAN
                         s = New StringBuilder
