@@ -268,7 +268,7 @@ Public Module modJSONParser
                 sBuilder.Append("NumberLong(" & JSONValue.NumVal.ToString & ")")
 
             Case JSONParser.JSONValue.Type.NUMBER
-                sBuilder.Append(JSONValue.NumVal.ToString)
+                sBuilder.Append(JSONValue.NumVal.ToString(Globalization.CultureInfo.InvariantCulture))
 
             Case JSONParser.JSONValue.Type.OBJECT
                 StringFromJSONObject(JSONValue.ObjVal, sBuilder)
@@ -313,7 +313,7 @@ Public Module modJSONParser
             If AscW(retValue(i)) > 255 Then
                 'Value is not ascii, convert to \u hex character
                 Dim chr As String = retValue(i)
-                Dim byteValue() As Byte = Text.Encoding.Unicode.GetBytes(chr)
+                Dim byteValue() As Byte = {CByte(Convert.ToInt32(retValue(i)) And &HFF), CByte(Convert.ToInt32(retValue(i)) >> 8)}
 
                 Dim hexStr1 As String = byteValue(1).ToString("X2")
                 Dim hexStr0 As String = byteValue(0).ToString("X2")
@@ -354,7 +354,7 @@ Public Module modJSONParser
             If AscW(retValue(i)) > 255 Then
                 'Value is not ascii, convert to \u hex character
                 Dim chr As String = retValue(i)
-                Dim byteValue() As Byte = Text.Encoding.Unicode.GetBytes(chr)
+                Dim byteValue() As Byte = {CByte(Convert.ToInt32(retValue(i)) And &HFF), CByte(Convert.ToInt32(retValue(i)) >> 8)}
 
                 Dim hexStr1 As String = byteValue(1).ToString("X2")
                 Dim hexStr0 As String = byteValue(0).ToString("X2")
@@ -403,7 +403,7 @@ Public Module modJSONParser
                     Dim byte0 As Integer = Convert.ToInt32(retstring.Substring(thisPos + 2, 2), 16)
                     Dim byte1 As Integer = Convert.ToInt32(retstring.Substring(thisPos + 4, 2), 16)
 
-                    retstring = retstring.Substring(0, thisPos) & Text.Encoding.Unicode.GetString(New Byte() {byte1, byte0}) & retstring.Substring(thisPos + 6)
+                    retstring = retstring.Substring(0, thisPos) & ChrW(byte0 * 256 + byte1) & retstring.Substring(thisPos + 6)
 
             End Select
 
@@ -635,7 +635,7 @@ Public Module modJSONParser
                                 bytes(0) = Convert.ToInt32(txtB(0), 16) * 16 + Convert.ToInt32(txtB(1), 16)
                                 bytes(1) = Convert.ToInt32(txtA(0), 16) * 16 + Convert.ToInt32(txtA(1), 16)
 
-                                sBuilder.Append(Text.Encoding.Unicode.GetString(bytes))
+                                sBuilder.Append(ChrW(CInt(bytes(1)) * 256 + bytes(0)))
                             Else
                                 sBuilder.Append(ProcessEscapedStringValue(readChar.Value))
                             End If
@@ -690,7 +690,7 @@ Public Module modJSONParser
                                     End If
                                 End While
 
-                                Return New JSONParser.JSONValue(JSONParser.JSONValue.Type.NUMBER, sBuilder.ToString)
+                                Return New JSONParser.JSONValue(JSONParser.JSONValue.Type.NUMBER, Double.Parse(sBuilder.ToString, Globalization.CultureInfo.InvariantCulture))
 
                             Case Else
                                 'Just adding the digit
