@@ -236,7 +236,7 @@ Partial Public Class Core
         For p = 0 To rl.Warnings.Count - 1
             outWarnings.Add(rl.Warnings(p))
         Next
-        If RefreshLocalCopy.DoRefresh Then
+        If OK AndAlso RefreshLocalCopy.DoRefresh Then
             If Not rl.ReadItemFailed Then
                 If FASTER Then
                     Replacement = APIClone(Of Mappings)(rl.ReadItem)
@@ -244,7 +244,7 @@ Partial Public Class Core
                     Replacement = JSONDeserialise(Of Mappings)(JSONSerialise(rl.ReadItem))
                 End If
             End If
-            ' RefreshFailed and FailReason are set from rl whenever a refresh was requested.
+            ' RefreshFailed and FailReason are set from rl whenever a requested refresh was sent.
             RefreshLocalCopy.RefreshFailed = rl.ReadItemFailed
             RefreshLocalCopy.FailReason = rl.ReadItemFailReason
         End If

@@ -66,9 +66,9 @@ Partial Public Class Core
     End If
     Dim bOK As Boolean = SendAPIQuery(Of Result(Of Roster))(RequestType.PUT, AuditDescription, Client, "Rosters", resResponse, Query, outError)
 
-    ' The refresh outcome is applied whether or not the send succeeded. Only ReadItemFailed
-    ' decides whether Replacement is overwritten.
-    If RefreshLocalCopy.DoRefresh = True Then
+    ' The refresh outcome is applied only when the send succeeded. ReadItemFailed then decides
+    ' whether Replacement is overwritten.
+    If bOK AndAlso RefreshLocalCopy.DoRefresh = True Then
       If resResponse.ReadItemFailed = False Then
         If FASTER = True Then
           ' The caller's roster is replaced by a copy of the server's version, so it does not

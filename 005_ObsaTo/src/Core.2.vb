@@ -163,9 +163,8 @@ Partial Public Class Core
         Dim bResult As Boolean = SendAPIQuery(Of Result(Of Access))(Core.RequestType.POST, AuditDescription,
                     Client, "Access", result, q, outError)
 
-        ' The refresh here depends on DoRefresh and ReadItemFailed only; bResult is not checked
-        ' first.
-        If RefreshLocalCopy.DoRefresh = True Then
+        ' The refresh is applied only when the request succeeded, as in the update calls.
+        If bResult AndAlso RefreshLocalCopy.DoRefresh = True Then
             If result.ReadItemFailed = False Then
                 If FASTER = True Then
                     Replacement = APIClone(result.ReadItem)
@@ -337,7 +336,7 @@ Partial Public Class Core
         Dim bResult As Boolean = SendAPIQuery(Of Result(Of AccrualsListItem))(Core.RequestType.POST, AuditDescription,
                     Client, "Accruals", result, q, outError)
 
-        If RefreshLocalCopy.DoRefresh = True Then
+        If bResult AndAlso RefreshLocalCopy.DoRefresh = True Then
             If result.ReadItemFailed = False Then
                 If FASTER = True Then
                     Replacement = APIClone(result.ReadItem)
