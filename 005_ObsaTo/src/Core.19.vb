@@ -577,7 +577,17 @@ ContinueRecursing:
 				End Select
 			Else
 				If IsEscaped Then
-					sBuilder.Append(ProcessEscapedStringValue(outLastCharRead.Value))
+					If outLastCharRead.Value = "u"c Then
+						Dim HexText As String = ""
+						For i As Integer = 1 To 4
+							outLastCharRead = ReadUnicode(FromStream)
+							If Not outLastCharRead.HasValue Then Throw New Exception("Invalid JSON: Unexpected end of data")
+							HexText &= outLastCharRead.Value
+						Next
+						sBuilder.Append(ChrW(Convert.ToInt32(HexText, 16)))
+					Else
+						sBuilder.Append(ProcessEscapedStringValue(outLastCharRead.Value))
+					End If
 					IsEscaped = False
 				Else
 					Select Case outLastCharRead.Value
