@@ -22,6 +22,19 @@ Public Class CoreTests
     End Sub
 
     <Fact>
+    Public Sub Json_WritesAFractionWithAPointUnderADecimalCommaCulture()
+        Dim r = NewRoster()
+        r.BudgetWages = 1.5
+        Dim was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Contains("BudgetWages:1.5", Core.JSONSerialise(r))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = was
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ConvertToObject_GivesTwoIndependentCopies()
         Dim copy As Core.Roster = Nothing
         Dim orig = Core.ConvertToObject(Of Core.Roster)(Core.JSONSerialise(NewRoster()), copy)
@@ -122,6 +135,48 @@ Public Class CoreTests
     <Fact>
     Public Sub JsonDeserialise_ThrowsOnBrokenJson()
         Assert.ThrowsAny(Of Exception)(Function() Core.JSONDeserialise(Of Core.Roster)("{""BudgetWages"":"))
+    End Sub
+
+    <Fact>
+    Public Sub APIClone_KeepsApartTwoSplitClassesOfOneName()
+        Dim rosterSplit = Core.APIClone(New Core.Roster.Split With {.Role = "Cook", .Department = "Kitchen"})
+        Dim timesheetSplit = Core.APIClone(New Core.Timesheet.Split With {.Role = "Chef", .IsOT = True})
+
+        Assert.Equal("Kitchen", rosterSplit.Department)
+        Assert.Equal("Chef", timesheetSplit.Role)
+        Assert.True(timesheetSplit.IsOT)
+    End Sub
+
+    <Fact>
+    Public Sub JsonParser_ReadsANestedArrayFollowedByANewline()
+        Dim a = modJSONParser.ConvertToJSONArray("[" & vbLf & "  [1, 2]" & vbLf & "]")
+
+        Assert.Equal(1, a.Count)
+        Assert.Equal(2, a(0).ArrayVal.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Json_KeepsACharacterOutsideTheBasicPlane()
+        Dim r = NewRoster()
+        Dim code As String = "S" & ChrW(&HD83D) & ChrW(&HDE42)
+        r.Days(#3/5/2024#).Shifts(0).StaffCode = code
+
+        Dim back = Core.ConvertToObject(Of Core.Roster)(Core.JSONSerialise(r))
+
+        Assert.Equal(code, back.Days(#3/5/2024#).Shifts(0).StaffCode)
+    End Sub
+
+    <Fact>
+    Public Sub ClassKeyedDictionary_SurvivesReadAndClone()
+        Dim m As New Core.Mappings
+        m.StorePrefix(New Core.DBStoreMappingKey With {.SiteCode = "S1", .Location = "Bar"}) = "B"
+        m.StorePrefix(New Core.DBStoreMappingKey With {.SiteCode = "S1", .Location = "Deck"}) = "D"
+
+        For Each copy As Core.Mappings In {Core.ConvertToObject(Of Core.Mappings)(Core.JSONSerialise(m)), Core.APIClone(m)}
+            Assert.Equal(2, copy.StorePrefix.Count)
+            Assert.Equal("Deck", copy.StorePrefix.Keys(1).Location)
+            Assert.Equal("D", copy.StorePrefix.Values(1))
+        Next
     End Sub
 
 End Class

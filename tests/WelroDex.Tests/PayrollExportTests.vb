@@ -228,6 +228,17 @@ Public Class PayrollExportTests
     End Sub
 
     ''' <summary>
+    ''' A calendar event whose description holds a line break, a comma and a semicolon keeps it on its
+    ''' one DESCRIPTION line, escaped as the calendar format asks, so no text falls onto a line of its own.
+    ''' </summary>
+    <Fact>
+    Public Sub VcalDescriptionWithALineBreakStaysOnItsLine()
+        Dim ev As New vCalendar.vEvent("") With {.DTStart = Monday.AddHours(9), .DTEnd = Monday.AddHours(10), .Description = "Annual Leave" & vbCrLf & "Bar, Kitchen; Floor"}
+        Dim lines = ev.ToString.Split({Environment.NewLine}, StringSplitOptions.None)
+        Assert.Contains("DESCRIPTION:Annual Leave\nBar\, Kitchen\; Floor", lines)
+    End Sub
+
+    ''' <summary>
     ''' Job 26: the employee-type mappings listed and saved by frmAttache (its grid filled on Shown, read
     ''' back on OK), then used as the staff import uses them to place an employee in a pay group.
     ''' </summary>
