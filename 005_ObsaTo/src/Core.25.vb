@@ -11,6 +11,33 @@ Partial Public Class Core
     Private Const BUFFER_BYTES As Integer = 1024 * 256
 #End If
 
+    ''' <summary>
+    ''' Compresses a request body into memory, so its length is known before the headers are signed.
+    ''' </summary>
+    Private Shared Function GzipBytes(Data() As Byte) As Byte()
+        Using oMemStream As New MemoryStream()
+            Using oCompStream As New GZipStream(oMemStream, CompressionMode.Compress)
+                oCompStream.Write(Data, 0, Data.Length)
+            End Using
+            Return oMemStream.ToArray
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Writes a request body once the headers are set; a failure is passed back in outResponse.
+    ''' </summary>
+    Private Shared Function WriteRequestBody(oHttpRequest As WebRequest, Body() As Byte, ByRef outResponse As String) As Boolean
+        Try
+            Using oReqStream As Stream = oHttpRequest.GetRequestStream()
+                oReqStream.Write(Body, 0, Body.Length)
+            End Using
+            Return True
+        Catch ex As Exception
+            outResponse = ex.Message
+            Return False
+        End Try
+    End Function
+
     Private Function GetHTTPResponse(ByVal RequestType As RequestType,
                                      ByVal EndPoint As String,
                                      ByVal Client As String,
@@ -54,19 +81,7 @@ Partial Public Class Core
         Dim sPostXML As String = JSONSerialise(Query)
         Dim btCompressed() As Byte = Nothing
         If RequestType = Core.RequestType.POST Then
-            Try
-                Dim btPostXML() As Byte = System.Text.Encoding.UTF8.GetBytes(sPostXML)
-                Using oMemStream As New MemoryStream()
-                    Using oCompStream As New System.IO.Compression.GZipStream(oMemStream, IO.Compression.CompressionMode.Compress)
-                        oCompStream.Write(btPostXML, 0, btPostXML.Length)
-                    End Using
-                    btCompressed = oMemStream.ToArray
-                End Using
-            Catch ex As Exception
-                outResponse = ex.Message
-                Return False
-            End Try
-
+            btCompressed = GzipBytes(System.Text.Encoding.UTF8.GetBytes(sPostXML))
             lRequestHeaders.Add("Content-Encoding: gzip")
             lRequestHeaders.Add("Content-Type: application/json")
             oHttpRequest.ContentType = "application/json"
@@ -96,16 +111,7 @@ Partial Public Class Core
                                                                 qs,
                                                                 sResponseStatus))
 
-        If btCompressed IsNot Nothing Then
-            Try
-                Using oReqStream As Stream = oHttpRequest.GetRequestStream()
-                    oReqStream.Write(btCompressed, 0, btCompressed.Length)
-                End Using
-            Catch ex As Exception
-                outResponse = ex.Message
-                Return False
-            End Try
-        End If
+        If btCompressed IsNot Nothing AndAlso Not WriteRequestBody(oHttpRequest, btCompressed, outResponse) Then Return False
 
         Dim oHTTPResponse As WebResponse = Nothing
         Try
@@ -305,19 +311,7 @@ Partial Public Class Core
         Dim sPostXML As String = JSONSerialise(Query)
         Dim btCompressed() As Byte = Nothing
         If RequestType = Core.RequestType.POST Then
-            Try
-                Dim btPostXML() As Byte = System.Text.Encoding.UTF8.GetBytes(sPostXML)
-                Using oMemStream As New MemoryStream()
-                    Using oCompStream As New System.IO.Compression.GZipStream(oMemStream, IO.Compression.CompressionMode.Compress)
-                        oCompStream.Write(btPostXML, 0, btPostXML.Length)
-                    End Using
-                    btCompressed = oMemStream.ToArray
-                End Using
-            Catch ex As Exception
-                outResponse = ex.Message
-                Return False
-            End Try
-
+            btCompressed = GzipBytes(System.Text.Encoding.UTF8.GetBytes(sPostXML))
             lRequestHeaders.Add("Content-Encoding: gzip")
             lRequestHeaders.Add("Content-Type: application/json")
             oHttpRequest.ContentType = "application/json"
@@ -352,16 +346,7 @@ Partial Public Class Core
                                                                 ""))
         End If
 
-        If btCompressed IsNot Nothing Then
-            Try
-                Using oReqStream As Stream = oHttpRequest.GetRequestStream()
-                    oReqStream.Write(btCompressed, 0, btCompressed.Length)
-                End Using
-            Catch ex As Exception
-                outResponse = ex.Message
-                Return False
-            End Try
-        End If
+        If btCompressed IsNot Nothing AndAlso Not WriteRequestBody(oHttpRequest, btCompressed, outResponse) Then Return False
 
         Dim tStartDownload As Date = Now
         Dim oHTTPResponse As WebResponse = Nothing

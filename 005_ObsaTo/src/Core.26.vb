@@ -119,14 +119,7 @@ Partial Public Class Core
 
     'Prepare the body so its length is known before the headers are set
     Dim aBody As Byte() = RawData
-    If CompressRawData Then
-      Using oMem As New MemoryStream()
-        Using oZip As New GZipStream(oMem, CompressionMode.Compress)
-          oZip.Write(RawData, 0, RawData.Length)
-        End Using
-        aBody = oMem.ToArray()
-      End Using
-    End If
+    If CompressRawData Then aBody = GzipBytes(RawData)
     rq.ContentLength = aBody.Length
 
     aHeaders.Add("Content-Encoding: gzip")
@@ -175,14 +168,7 @@ Partial Public Class Core
     End If
 
     'Write the data up to the remote stream
-    Try
-      Using oReqStream As Stream = rq.GetRequestStream
-        oReqStream.Write(aBody, 0, aBody.Length)
-      End Using
-    Catch ex As Exception
-      outResponse = ex.Message
-      Return False
-    End Try
+    If Not WriteRequestBody(rq, aBody, outResponse) Then Return False
 
     'Execute
     Dim rs As WebResponse = Nothing
