@@ -30,10 +30,8 @@ Partial Public Class Core
     'Serialise each item in collection
     Dim EmptyObject As Object = Nothing
     For iItemIndex As Integer = 0 To itemCount - 1
-      If HasPrimitiveTypeArg AndAlso TryCast(ToSerialise, ICollection)(iItemIndex) Is Nothing AndAlso GenArguments(0) Is GetType(String) Then
-        Buf &= If(Buf = "", "", ",") & """"""
-      ElseIf HasPrimitiveTypeArg Then
-        Buf &= If(Buf = "", "", ",") & FormatJSONValueForOutput(ForMongoDB, TryCast(ToSerialise, ICollection)(iItemIndex))
+      If HasPrimitiveTypeArg Then
+        Buf &= If(Buf = "", "", ",") & FormatJSONValueForOutput(ForMongoDB, TryCast(ToSerialise, ICollection)(iItemIndex), GenArguments(0))
       Else
         Dim SubBuf As String = ""
         Dim Obj As Object = TryCast(ToSerialise, ICollection)(iItemIndex)
@@ -56,7 +54,9 @@ Partial Public Class Core
     Next
     Return Buf
   End Function
-  Private Shared Function FormatJSONValueForOutput(ByVal ForMongoDB As Boolean, ByVal Value As Object) As String
+  ''' <param name="DeclaredType">The type a null Value was declared as, where the caller knows it: a
+  ''' null string is written as "".</param>
+  Private Shared Function FormatJSONValueForOutput(ByVal ForMongoDB As Boolean, ByVal Value As Object, Optional ByVal DeclaredType As Type = Nothing) As String
     If Value Is Nothing Then
       If TypeOf Value Is Boolean Then
         Return "false"
@@ -68,7 +68,7 @@ Partial Public Class Core
         End If
       ElseIf TypeOf Value Is Long AndAlso ForMongoDB Then
         Return "NumberLong(0)"
-      ElseIf TypeOf Value Is String Then
+      ElseIf TypeOf Value Is String OrElse DeclaredType Is GetType(String) Then
         Return """"""
       Else
         Return CStr(0)

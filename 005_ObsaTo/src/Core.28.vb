@@ -261,7 +261,7 @@ Partial Public Class Core
         If LISTIDX < ItemCountOrig AndAlso TryCast(OldValue, ICollection).Cast(Of Object).ElementAtOrDefault(LISTIDX) <> TryCast(NewValue, ICollection).Cast(Of Object).ElementAtOrDefault(LISTIDX) Then
           outChanged = True
         End If
-        ListChanges &= If(ListChanges = "", "", ",") & If(FirstItemTypeCode = TypeCode.String AndAlso TryCast(NewValue, ICollection).Cast(Of Object).ElementAtOrDefault(LISTIDX) Is Nothing, """""", FormatJSONValueForOutput(True, TryCast(NewValue, ICollection).Cast(Of Object).ElementAtOrDefault(LISTIDX)))
+        ListChanges &= If(ListChanges = "", "", ",") & FormatJSONValueForOutput(True, TryCast(NewValue, ICollection).Cast(Of Object).ElementAtOrDefault(LISTIDX), FirstItemType)
       End If
     Next
 

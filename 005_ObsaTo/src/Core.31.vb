@@ -379,7 +379,7 @@ Partial Public Class Core
 
                     ' Scalars are written whether or not they changed, so a scalar array is always
                     ' sent in full.
-                    sb.Append(If(sb.Length = 0, "", ",") & If(tc = TypeCode.String AndAlso TryCast(NewValue, ICollection).Cast(Of Object).ElementAtOrDefault(i) Is Nothing, """""", FormatJSONValueForOutput(True, TryCast(NewValue, ICollection).Cast(Of Object).ElementAtOrDefault(i))))
+                    sb.Append(If(sb.Length = 0, "", ",") & FormatJSONValueForOutput(True, TryCast(NewValue, ICollection).Cast(Of Object).ElementAtOrDefault(i), typ))
                 End If
             Next
         End If
