@@ -11,10 +11,7 @@ Partial Public Class frmLorvoNoConfig
         Using overlay As New AppSettings.ControlHelpers.WaitingOverlay(Me)
             mSilkConfig.LoadRoleMappingsList()
 
-            For i As Integer = fpRosterTypes.Controls.Count - 1 To 0 Step -1
-                fpRosterTypes.Controls(i).Dispose()
-            Next
-            fpRosterTypes.Controls.Clear()
+            DisposeRosterTypeControls()
 
             For Each r In mSilkConfig.RosterRoleMappings.Items.Values
                 Dim sub1 = (New uct_SimpleSalonRosterTypeToRoleMapping(r, mSilkConfig.BridaToUserRoles, mSilkConfig.BridaToTSRoles, mSilkConfig.BridaToLeaveRoles))
@@ -23,6 +20,16 @@ Partial Public Class frmLorvoNoConfig
             Next
         End Using
         ControlTools.ControlLayout.Apply(fpRosterTypes)
+    End Sub
+
+    ''' <summary>
+    ''' Disposes every roster type mapping control. Disposing a control also removes it from
+    ''' fpRosterTypes, so the panel is left empty.
+    ''' </summary>
+    Private Sub DisposeRosterTypeControls()
+        For i As Integer = fpRosterTypes.Controls.Count - 1 To 0 Step -1
+            fpRosterTypes.Controls(i).Dispose()
+        Next
     End Sub
 
     Private Sub OnLoadSitesRequested(sender As Object, e As EventArgs)
@@ -130,23 +137,9 @@ Partial Public Class frmLorvoNoConfig
 #End Region
 
     Private Sub ReloadRosterTypes(sender As Object, e As EventArgs)
-        Using overlay As New AppSettings.ControlHelpers.WaitingOverlay(Me)
-            ' Replaced with a new empty mappings object so the reload starts from nothing.
-            mSilkConfig.RosterRoleMappings = New clSimpleSalonRosterRoleMappings()
-
-            mSilkConfig.LoadRoleMappingsList()
-            For i As Integer = fpRosterTypes.Controls.Count - 1 To 0 Step -1
-                fpRosterTypes.Controls(i).Dispose()
-            Next
-            fpRosterTypes.Controls.Clear()
-
-            For Each r In mSilkConfig.RosterRoleMappings.Items.Values
-                Dim sub1 = (New uct_SimpleSalonRosterTypeToRoleMapping(r, mSilkConfig.BridaToUserRoles, mSilkConfig.BridaToTSRoles, mSilkConfig.BridaToLeaveRoles))
-                fpRosterTypes.Controls.Add(sub1)
-                Application.DoEvents()
-            Next
-        End Using
-        ControlTools.ControlLayout.Apply(fpRosterTypes)
+        ' Replaced with a new empty mappings object so the reload starts from nothing.
+        mSilkConfig.RosterRoleMappings = New clSimpleSalonRosterRoleMappings()
+        BuildRosterTypeControls(sender, e)
     End Sub
 
     Private Sub OnSortColumn(sender As Object, e As SortColEventArgs) Handles grdSSStaff.AfterSort

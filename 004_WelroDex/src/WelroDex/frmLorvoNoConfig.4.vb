@@ -170,10 +170,7 @@ Partial Public Class frmLorvoNoConfig
             Me.grdSiteMappings.Rows.Count = 1
             Me.grdSSStaff.Rows.Count = 1
             Me.grdBridaToStaff.Rows.Count = 1
-            For i As Integer = Me.fpRosterTypes.Controls.Count - 1 To 0 Step -1
-                Me.fpRosterTypes.Controls(i).Dispose()
-            Next
-            Me.fpRosterTypes.Controls.Clear()
+            DisposeRosterTypeControls()
             LoadSSConfig()
         End Using
 

@@ -27,14 +27,10 @@ Partial Public Class frmStaffEdit_API
         Dim iNumItems As Integer
         Dim iCount As Integer
         Dim iAccrualIndex As Integer
-        Dim bForWeeksPerYear As Boolean
-        Dim eBasis As modEnums.enmAccrualBasis
 
         Dim iLastItem As Integer
         Dim iItem As Integer
         Dim iStaffAccrual As Integer
-        Dim bWeeksBasis As Boolean
-        Dim eItemBasis As modEnums.enmAccrualBasis
         Dim strExcludeList As List(Of String)
 
         Dim iGroup As Integer
@@ -121,16 +117,7 @@ Partial Public Class frmStaffEdit_API
                             lvwItem.SubItems.Item(1).Text = ""
                         Else
                             ' account for weeks per year accruals when required
-                            bForWeeksPerYear = False
-                            eBasis = mpayUse.Groups.Item(iGroup).Accruals.Item(iAccrualIndex).Basis
-                            Select Case eBasis
-                                ' This pass treats three bases as weeks-per-year; the second pass
-                                ' below checks the same three.
-                                Case modEnums.enmAccrualBasis.accrue_weeks_per_year_worked, modEnums.enmAccrualBasis.accrue_fixed_weeks_per_year_worked, modEnums.enmAccrualBasis.nz_accrue_fixed_weeks_per_year_worked
-                                    bForWeeksPerYear = True
-                            End Select
-
-                            If bForWeeksPerYear Then
+                            If IsWeeksPerYearBasis(mpayUse.Groups.Item(iGroup).Accruals.Item(iAccrualIndex).Basis) Then
                                 ' A weeks-per-year accrual clears the balance column header for
                                 ' the whole list.
                                 lvwAccruals.Columns(1).Text = ""
@@ -160,14 +147,7 @@ Partial Public Class frmStaffEdit_API
                         If iStaffAccrual = -1 Then
                             lvwAccruals.Items(iItem).SubItems.Item(1).Text = ""
                         Else
-                            bWeeksBasis = False
-                            eItemBasis = mpayUse.Groups.Item(iGroup).Accruals.Item(iStaffAccrual).Basis
-                            Select Case eItemBasis
-                                Case modEnums.enmAccrualBasis.accrue_weeks_per_year_worked, modEnums.enmAccrualBasis.accrue_fixed_weeks_per_year_worked, modEnums.enmAccrualBasis.nz_accrue_fixed_weeks_per_year_worked
-                                    bWeeksBasis = True
-                            End Select
-
-                            If bWeeksBasis Then
+                            If IsWeeksPerYearBasis(mpayUse.Groups.Item(iGroup).Accruals.Item(iStaffAccrual).Basis) Then
                                 lvwAccruals.Columns(1).Text = ""
                             End If
 
@@ -192,6 +172,18 @@ Partial Public Class frmStaffEdit_API
             End If
         End If
     End Sub
+
+    ''' <summary>
+    ''' The accrual bases whose balance is shown in weeks, which clears the balance column
+    ''' header. Both passes of LoadAccruals use this one list.
+    ''' </summary>
+    Private Shared Function IsWeeksPerYearBasis(ByVal basis As modEnums.enmAccrualBasis) As Boolean
+        Select Case basis
+            Case modEnums.enmAccrualBasis.accrue_weeks_per_year_worked, modEnums.enmAccrualBasis.accrue_fixed_weeks_per_year_worked, modEnums.enmAccrualBasis.nz_accrue_fixed_weeks_per_year_worked
+                Return True
+        End Select
+        Return False
+    End Function
 
     Private Sub PopulateRateGrid(ByVal bSelected As Boolean, ByVal sTag As String, ByVal sRateName As String, ByVal sgRate As Single, ByVal sPayCode As String, ByVal sParallelCode As String, ByVal bEditable As Boolean)
         Dim dbMain As PayrollExporter.IAppInfo

@@ -173,7 +173,13 @@ Partial Public Class frmSurveySettings
 
     Sub ClearQuestion()
 
+        ' The removed question controls are disposed, not just detached.
+        Dim oldControls(fpquestion.Controls.Count - 1) As System.Windows.Forms.Control
+        fpquestion.Controls.CopyTo(oldControls, 0)
         fpquestion.Controls.Clear()
+        For Each oldControl As System.Windows.Forms.Control In oldControls
+            oldControl.Dispose()
+        Next
 
     End Sub
 End Class

@@ -185,22 +185,15 @@ Partial Public Class frmSurveySettings
     End Sub
 
     Public Sub ShowQuestion(thisQuestion As Surveys.SurveyQuestion)
+        ' Only a top-level question resets the form. Sub-questions are appended below it.
+        If Not thisQuestion.IsSubQuestion Then ClearQuestion()
+
         Dim con As New ucSurveyQuestionEntry(thisQuestion)
 
         'Hook up the event-handlers:
         AddHandler con.AddSubQuestion, AddressOf AddQuestion
         AddHandler con.RemoveSubQuestion, AddressOf RemoveQuestion
 
-        ' Only a top-level question resets the form, and the removed controls are disposed.
-        ' Sub-questions are appended below it.
-        If Not thisQuestion.IsSubQuestion Then
-            Dim oldControls(Me.fpquestion.Controls.Count - 1) As System.Windows.Forms.Control
-            Me.fpquestion.Controls.CopyTo(oldControls, 0)
-            Me.fpquestion.Controls.Clear()
-            For Each oldControl As System.Windows.Forms.Control In oldControls
-                oldControl.Dispose()
-            Next
-        End If
         Me.fpquestion.Controls.Add(con)
 
         If thisQuestion.IsSubQuestion Then

@@ -12,20 +12,10 @@ Public Module modNewControls
     End Sub
 
     Public Sub DrawRoundedRectangle(ByVal control As System.Windows.Forms.Control, ByVal graphics As Graphics, ByVal colour As Color, Optional ByVal CornerDiameter As Integer = 16)
-        Dim DrawArea As Rectangle = control.ClientRectangle
         ' The width and height are cut by one because a one-pixel pen covers the right and bottom
         ' edge pixels. For a 100x40 client area the path spans columns 0 to 99 and rows 0 to 39,
         ' which all stay inside the control.
-        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter), DrawPen As New Pen(colour), DrawBrush As New SolidBrush(colour)
-            graphics.SmoothingMode = SmoothingMode.None   ' this will ensure we get a single pixel width path
-            graphics.DrawPath(DrawPen, DrawPath)
-            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Top + 2, 1, 1)
-            ' ClientRectangle always starts at 0,0, so Width - 3 is two pixels in from the right
-            ' edge.
-            graphics.FillRectangle(DrawBrush, DrawArea.Width - 3, DrawArea.Top + 2, 1, 1)
-            graphics.FillRectangle(DrawBrush, DrawArea.Width - 3, DrawArea.Height - 3, 1, 1)
-            graphics.FillRectangle(DrawBrush, DrawArea.Left + 2, DrawArea.Height - 3, 1, 1)
-        End Using
+        DrawRoundedRectangleOffset(control, graphics, colour, 0, 0, 0, 0, CornerDiameter)
     End Sub
 
     Public Sub DrawRoundedBottomRectangle(ByVal control As System.Windows.Forms.Control, ByVal graphics As Graphics, ByVal colour As Color, Optional ByVal CornerDiameter As Integer = 16)
@@ -83,25 +73,16 @@ Public Module modNewControls
     End Sub
 
     Public Sub SetRoundedRegion(ByVal control As System.Windows.Forms.Control, Optional ByVal CornerDiameter As Integer = 16)
-        Dim DrawArea As Rectangle = control.ClientRectangle
-        Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter)
-            ' Widen replaces the path with the area the one-pixel stroke covers.
-            DrawPath.Widen(Pens.Black)
-            ' The widened stroke plus the fill shape makes the region also cover the pixels the
-            ' outline is drawn on, so clipping does not cut off the right and bottom border.
-            Using FillPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left, DrawArea.Top, DrawArea.Width - 1, DrawArea.Height - 1), CornerDiameter)
-                DrawPath.AddPath(FillPath, True)
-            End Using
-            Dim OldRegion As Region = control.Region
-            control.Region = New Region(DrawPath)
-            If OldRegion IsNot Nothing Then OldRegion.Dispose()
-        End Using
+        SetRoundedRegionOffset(control, 0, 0, 0, 0, CornerDiameter)
     End Sub
 
     Public Sub SetRoundedRegionOffset(ByVal control As System.Windows.Forms.Control, Optional ByVal OffsetLeft As Integer = 0, Optional ByVal OffsetTop As Integer = 0, Optional ByVal OffsetWidth As Integer = 0, Optional ByVal OffsetHeight As Integer = 0, Optional ByVal CornerDiameter As Integer = 16)
         Dim DrawArea As Rectangle = control.ClientRectangle
         Using DrawPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left + OffsetLeft, DrawArea.Top + OffsetTop, DrawArea.Width + OffsetWidth - 1, DrawArea.Height + OffsetHeight - 1), CornerDiameter)
+            ' Widen replaces the path with the area the one-pixel stroke covers.
             DrawPath.Widen(Pens.Black)
+            ' The widened stroke plus the fill shape makes the region also cover the pixels the
+            ' outline is drawn on, so clipping does not cut off the right and bottom border.
             Using FillPath As GraphicsPath = RoundedRectangle(New Rectangle(DrawArea.Left + OffsetLeft, DrawArea.Top + OffsetTop, DrawArea.Width + OffsetWidth - 1, DrawArea.Height + OffsetHeight - 1), CornerDiameter)
                 DrawPath.AddPath(FillPath, True)
             End Using

@@ -238,14 +238,14 @@ Module modSportal_SharedClasses
     End Function
 
     ''' <summary>
-    ''' Returns Nothing when the code is not in the list, so callers must allow for a missing staff
-    ''' member.
+    ''' Returns a new, empty staff item when the code is not in the list, so a missing staff member
+    ''' still gives a calendar name and events.
     ''' </summary>
     Private Function GetMongoListItemByCode(ByVal KeyField As String, ByVal list As SortedList(Of String, ObsaTo.Core.StaffListItem)) As ObsaTo.Core.StaffListItem
         If list.ContainsKey(KeyField) Then
             Return list(KeyField)
         Else
-            Return Nothing
+            Return New ObsaTo.Core.StaffListItem
         End If
     End Function
 
@@ -329,11 +329,8 @@ Module modSportal_SharedClasses
             _Result.Name = StringTable.StringTable.GetMessageText(88914) & Garvidex.RegLine1 & StringTable.StringTable.GetMessageText(88940)
             _Result.Name &= StartDate.Date.ToString(StringTable.StringTable.GetMessageText(88970))
         Else
-            staffcheck = GetMongoListItemByCode(StaffCode, AllStaff)
             ' An unknown StaffCode still produces a calendar, named from an empty staff item.
-            If staffcheck Is Nothing Then
-                staffcheck = New StaffListItem
-            End If
+            staffcheck = GetMongoListItemByCode(StaffCode, AllStaff)
             _Result.Name = StringTable.StringTable.GetMessageText(88914) & ResolveStaffName(staffcheck, AltStaffKey, False, True) & StringTable.StringTable.GetMessageText(88940)
             _Result.Name &= StartDate.Date.ToString(StringTable.StringTable.GetMessageText(88970))
         End If
@@ -346,9 +343,6 @@ Module modSportal_SharedClasses
                 ShiftStaffCode = tmpAllshifts(i).StaffCode
                 If StaffCode = "" OrElse StaffCode = ShiftStaffCode Then
                     staffcheck = GetMongoListItemByCode(ShiftStaffCode, AllStaff)
-                    If staffcheck Is Nothing Then
-                        staffcheck = New StaffListItem
-                    End If
                     If tmpAllshifts(i).Splits.Count > 0 Then
                         For s_split = 0 To tmpAllshifts(i).Splits.Count - 1
                             Dim evt As vCalendar.vEvent

@@ -26,7 +26,7 @@ Partial Public Class uctGrid
 
 				' Rewrites the cells with the header offset applied, since Rows.Insert placed vals
 				' from the first cell.
-				FillRowCells(Index, vals)
+				_ownerGrid.FillRowCells(Index, vals)
 
 				Exit Do
 			Loop
@@ -46,7 +46,7 @@ Partial Public Class uctGrid
 
 				CType(_ownerGrid.mGrid.Rows(Index), DataGridViewBand).Tag = Tag
 
-				FillRowCells(Index, vals)
+				_ownerGrid.FillRowCells(Index, vals)
 
 				Exit Do
 			Loop
@@ -70,36 +70,7 @@ Partial Public Class uctGrid
 
 				_ownerGrid.mGrid.Rows.Item(Index).DefaultCellStyle.BackColor = BackColour
 
-				FillRowCells(Index, vals)
-
-				Exit Do
-			Loop
-		End Sub
-
-		Private Sub FillRowCells(RowIndex As Int32, vals() As Object)
-			Dim i As Int32, ColIndex As Int32
-			Dim FirstItem As Int32 = 0
-
-			Do
-				If _ownerGrid.miRowHeaderWidth > 0 Then
-					If vals.Length > 0 Then
-						_ownerGrid.mGrid.Rows.Item(RowIndex).HeaderCell.Value = vals(0)
-						FirstItem = 1
-					End If
-				End If
-
-				' With a row header shown, vals(0) fills the header and only vals(1) onward go to
-				' cells. For example, with 3 columns and 5 values, i runs 0 to 3; i = 3 is
-				' skipped, so vals(4) is dropped.
-				For ColIndex = FirstItem To vals.Length - 1
-					i = ColIndex - FirstItem
-
-					If i < _ownerGrid.mGrid.ColumnCount Then
-						_ownerGrid(i, RowIndex).Value = vals(ColIndex)
-					End If
-				Next
-
-				_ownerGrid.usrRefreshScrollbars()
+				_ownerGrid.FillRowCells(Index, vals)
 
 				Exit Do
 			Loop
@@ -154,32 +125,12 @@ Partial Public Class uctGrid
 		End Property
 
 		Public Sub SetValues(Tag As Object, ByVal ParamArray vals() As Object)
-			Dim i As Int32, FirstItem As Int32
-			Dim ColIndex As Int32
-
 			Do
 				If _parentGrid.mGrid.Columns.Count = 0 Then Exit Do
 
 				CType(_parentGrid.mGrid.Rows(_rowIndex), DataGridViewBand).Tag = Tag
 
-				FirstItem = 0
-
-				If _parentGrid.miRowHeaderWidth > 0 Then
-					If vals.Length > 0 Then
-						CType(Me._parentGrid.mGrid.Rows.Item(_rowIndex).HeaderCell, DataGridViewCell).Value = vals(0)
-						FirstItem = 1
-					End If
-				End If
-
-				For ColIndex = FirstItem To vals.Length - 1
-					i = ColIndex - FirstItem
-
-					If i < _parentGrid.mGrid.ColumnCount Then
-						_parentGrid(i, _rowIndex).Value = vals(ColIndex)
-					End If
-				Next
-
-				_parentGrid.usrRefreshScrollbars()
+				_parentGrid.FillRowCells(_rowIndex, vals)
 
 				Exit Do
 			Loop
@@ -228,6 +179,33 @@ Partial Public Class uctGrid
 			Me._rowIndex = RowIndex
 		End Sub
 	End Class
+
+	''' <summary>
+	''' Writes vals into row RowIndex. With a row header shown, vals(0) fills the header and only
+	''' vals(1) onward go to cells. For example, with 3 columns and 5 values, i runs 0 to 3; i = 3
+	''' is skipped, so vals(4) is dropped.
+	''' </summary>
+	Private Sub FillRowCells(RowIndex As Int32, vals() As Object)
+		Dim i As Int32, ColIndex As Int32
+		Dim FirstItem As Int32 = 0
+
+		If miRowHeaderWidth > 0 Then
+			If vals.Length > 0 Then
+				mGrid.Rows.Item(RowIndex).HeaderCell.Value = vals(0)
+				FirstItem = 1
+			End If
+		End If
+
+		For ColIndex = FirstItem To vals.Length - 1
+			i = ColIndex - FirstItem
+
+			If i < mGrid.ColumnCount Then
+				Me(i, RowIndex).Value = vals(ColIndex)
+			End If
+		Next
+
+		usrRefreshScrollbars()
+	End Sub
 End Class
 
 End Namespace

@@ -163,14 +163,7 @@ Partial Class uctRosterAPIv2_0
 
                     mroShift(ControlIndex).HideUnavailableDepts(llstDepts)
 
-                    Dim llstRoles As New List(Of String)
-
-                    llstRoles = modRolesDepts.GetAllAllowanceNames(False)
-
-                    For liIndex As Integer = 0 To mpayUse.Roles.Count - 1
-                        llstRoles.Add(mpayUse.Roles(liIndex).Name)
-                    Next
-                    mroShift(ControlIndex).HideUnavailableRoles(llstRoles, mtshCost.Days(RosterHelpers.RosterDate.AddDays(liItemNumber)).PHParts)
+                    mroShift(ControlIndex).HideUnavailableRoles(GetOpenShiftRoleNames(), mtshCost.Days(RosterHelpers.RosterDate.AddDays(liItemNumber)).PHParts)
                 Else
                     'hide depts not available for this person
                     mroShift(ControlIndex).HideUnavailableDepts(StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, lsStaffCodeForDay))
@@ -389,11 +382,7 @@ Partial Class uctRosterAPIv2_0
                         Next
 
                         mroShift(ControlIndex).HideUnavailableDepts(llstDepts)
-                        Dim llstRoles As List(Of String) = modRolesDepts.GetAllAllowanceNames(False)
-                        For liIndex As Integer = 0 To mpayUse.Roles.Count - 1
-                            llstRoles.Add(mpayUse.Roles(liIndex).Name)
-                        Next
-                        mroShift(ControlIndex).HideUnavailableRoles(llstRoles, mtshCost.Days(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).PHParts)
+                        mroShift(ControlIndex).HideUnavailableRoles(GetOpenShiftRoleNames(), mtshCost.Days(RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).PHParts)
                     Else
                         'hide depts not available for this person
                         mroShift(ControlIndex).HideUnavailableDepts(StaffRosterHelpers.GetStaffDepartments(Cloud.Session.modSession.Username, lsStaffCode))
@@ -425,6 +414,17 @@ Partial Class uctRosterAPIv2_0
 
     End Sub
 
+    ''' <summary>
+    ''' The roles a shift with no staff member may take: the active allowances, then every role
+    ''' of the pay group.
+    ''' </summary>
+    Private Function GetOpenShiftRoleNames() As List(Of String)
+        Dim llstRoles As List(Of String) = modRolesDepts.GetAllAllowanceNames(False)
+        For liIndex As Integer = 0 To mpayUse.Roles.Count - 1
+            llstRoles.Add(mpayUse.Roles(liIndex).Name)
+        Next
+        Return llstRoles
+    End Function
 
 End Class
 End Namespace
