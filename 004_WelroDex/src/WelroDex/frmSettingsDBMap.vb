@@ -570,20 +570,15 @@ Public Class frmSettingsDBMap
             'Enterprise Only....
             If OnlyShowAccrualMapping Then
                 If IncludeAccruals Then
+                    Dim AccrualBatch As String = If(_comodFiles.GarviDex.MYOBBySite, msSiteName, If(mPayrollFormat = 0, "", msBatch))
                     For R = 0 To Me.grdAccruals.usrRows.Count - 1
                         AccrualText = CStr(Me.grdAccruals(1, R).Value)
                         For M = mMYOBAccrualMappings.Count - 1 To 0 Step -1
-                            If mMYOBAccrualMappings(M).AccrualName = CStr(Me.grdAccruals.usrRows(R).Tag) AndAlso mMYOBAccrualMappings(M).Batch = If(_comodFiles.GarviDex.MYOBBySite, msSiteName, If(mPayrollFormat = 0, "", msBatch)) Then
+                            If mMYOBAccrualMappings(M).AccrualName = CStr(Me.grdAccruals.usrRows(R).Tag) AndAlso mMYOBAccrualMappings(M).Batch = AccrualBatch Then
                                 mMYOBAccrualMappings.RemoveAt(M)
                             End If
                         Next M
-                        If _comodFiles.GarviDex.MYOBBySite Then
-                            mMYOBAccrualMappings.Add(New clGlobalSettings.MyobSettings.clAccrualMapping(msSiteName, CStr(Me.grdAccruals.usrRows(R).Tag), AccrualText))
-                        ElseIf mPayrollFormat = 0 Then
-                            mMYOBAccrualMappings.Add(New clGlobalSettings.MyobSettings.clAccrualMapping("", CStr(Me.grdAccruals.usrRows(R).Tag), AccrualText))
-                        Else
-                            mMYOBAccrualMappings.Add(New clGlobalSettings.MyobSettings.clAccrualMapping(msBatch, CStr(Me.grdAccruals.usrRows(R).Tag), AccrualText))
-                        End If
+                        mMYOBAccrualMappings.Add(New clGlobalSettings.MyobSettings.clAccrualMapping(AccrualBatch, CStr(Me.grdAccruals.usrRows(R).Tag), AccrualText))
                     Next R
                 End If
             End If

@@ -132,13 +132,13 @@ Partial Public Class frmSurveySettings
     End Sub
 
     Private Sub OnPrintClick(ByVal a As Object, ByVal b As EventArgs)
-        Dim f As frmSurveyPrint = New frmSurveyPrint
+        Dim f As frmSurveyPrint
 
         If AppSettings.ControlHelpers.CaptureInProgress Then
-            f.Dispose()
             f = New frmNewLookSurveyPrint
+        Else
+            f = New frmSurveyPrint
         End If
-
 
         f.ShowDialog(Me)
         f.Dispose()

@@ -61,19 +61,13 @@ Partial Public Module modConvertToPrintableData
                                     End If
                                 End If
 
-                                ' Split 0 has no predecessor, so it is never merged; it is
-                                ' only department-filtered here.
-                                If l = 0 Then
-                                    If deptList.Count > 0 AndAlso Not deptList.Contains(.RosterSplits(l).Department) Then .RosterSplits.RemoveAt(l)
-                                    Exit For
-                                End If
-
                                 Dim tmpDidCombine As Boolean = False
 
                                 ' Splits merge only when role and department match and the gap
                                 ' between them is within SplitBreakDifferential. Math.Abs means a
-                                ' small overlap also merges.
-                                If .RosterSplits(l).RoleType = .RosterSplits(l - 1).RoleType AndAlso .RosterSplits(l).Department = .RosterSplits(l - 1).Department AndAlso _
+                                ' small overlap also merges. Split 0 has no predecessor, so it is
+                                ' never merged, only department-filtered.
+                                If l > 0 AndAlso .RosterSplits(l).RoleType = .RosterSplits(l - 1).RoleType AndAlso .RosterSplits(l).Department = .RosterSplits(l - 1).Department AndAlso _
                                     Math.Abs(.RosterSplits(l).Span.StartTime - .RosterSplits(l - 1).Span.EndTime) <= _comodFiles.GarviDex.SplitBreakDifferential Then
                                     ' The earlier split gets a new clTime built from the later end
                                     ' time, not the same object as the split being removed.
@@ -403,11 +397,12 @@ Partial Public Module modConvertToPrintableData
                     ' Every row, including the heading-free total row, has its height replaced by
                     ' the measured height of its longest text, in Arial 9 wrapped to the computed
                     ' width. This overrides the 30 given when each row was built.
-                    For r = 0 To sec.Rows.Count - 1
-                        Using label As New Label, g As Graphics = label.CreateGraphics(), measureFont As New Font("Arial", 9, FontStyle.Regular)
+                    Using label As New Label, g As Graphics = label.CreateGraphics(), measureFont As New Font("Arial", 9, FontStyle.Regular)
+                        Dim footerWidth As Integer = g.MeasureString(tFooter, measureFont).Width()
+                        For r = 0 To sec.Rows.Count - 1
 
                             Dim longestCellText As String = ""
-                            Dim width As Integer = g.MeasureString(tFooter, measureFont).Width()
+                            Dim width As Integer = footerWidth
                             ' this is just a rough calculation based on trial and error with debug print
                             Dim pageMargins As Single = (leftMargin + rightMargin) - 1
                             Dim cellWidth As Single = pageMargins / sec.Rows(r).Cells.Count
@@ -427,8 +422,8 @@ Partial Public Module modConvertToPrintableData
                                 sec.Rows(r).Height = thisHeight
 
                             Next
-                        End Using
-                    Next
+                        Next
+                    End Using
 
                     ' When enabled, the configured footer text prints at the bottom of each
                     ' employee's section.

@@ -345,6 +345,10 @@ Partial Public Module modConvertToPrintableData
                 End If
             End With
         Next
+        Dim lbl As New Label
+        Dim lblGraphics As Graphics = lbl.CreateGraphics
+        Dim measureFont As New Font(StringTable.StringTable.GetMessageText(35834), 9, FontStyle.Regular)
+        Dim refTextWidth As Integer = CInt(lblGraphics.MeasureString(StringTable.StringTable.GetMessageText(247692), measureFont).Width)
         For RowNum As Integer = 0 To (MaxRowSpan - 1)
             If LocOpts.Roster.PrintTotalHours Then    'Print bottom hours for each section
                 ' The total is printed only on the last line, as hours in format 17134. For
@@ -358,13 +362,10 @@ Partial Public Module modConvertToPrintableData
             End If
             Dim foundData As Boolean = False
             Dim longestText As String = ""
-            Dim lbl As New Label
-            Dim lblGraphics As Graphics = lbl.CreateGraphics
-            Dim measureFont As New Font(StringTable.StringTable.GetMessageText(35834), 9, FontStyle.Regular)
             ' Available width is the width of reference text 247692 in the 9 pt font, less 38
             ' times the average margin share per cell. For example, margins of 20 and 20 with 10
             ' cells give (20 + 20 - 1) / 10 = 3.9, and 3.9 × 38 = 148.2 is taken off.
-            Dim availWidth As Integer = CInt(lblGraphics.MeasureString(StringTable.StringTable.GetMessageText(247692), measureFont).Width)
+            Dim availWidth As Integer = refTextWidth
             Dim leftMargin As Single = LocOpts.Printing.LeftMargin
             Dim rightMargin As Single = LocOpts.Printing.RightMargin
             Dim avgEachWidth As Single = (leftMargin + rightMargin - 1) / cols(RowNum).Cells.Count
@@ -398,9 +399,6 @@ Partial Public Module modConvertToPrintableData
                     End If
                 End If
             Next
-            measureFont.Dispose()
-            lblGraphics.Dispose()
-            lbl.Dispose()
             ' A line with no day cells never enters the loop, so foundData stays False and the
             ' line is not added.
             If foundData Then
@@ -409,6 +407,9 @@ Partial Public Module modConvertToPrintableData
 
             End If
         Next
+        measureFont.Dispose()
+        lblGraphics.Dispose()
+        lbl.Dispose()
     End Sub
 
     ''' <summary>

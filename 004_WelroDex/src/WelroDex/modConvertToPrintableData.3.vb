@@ -177,15 +177,14 @@ Namespace WelroDex
                     Else
                         ' Non-numeric cells read as -9999 and are left out of that column's
                         ' total.
-                        CellValue = CSng(IifValue(IsNumeric(TSSectionDetail.Rows(j).Cells(p).Body.Text), ValToDouble(GetText(TSSectionDetail.Rows(j).Cells(p).Body)), -9999))
+                        Dim CellIsNumeric As Boolean = IsNumeric(TSSectionDetail.Rows(j).Cells(p).Body.Text)
+                        CellValue = CSng(IifValue(CellIsNumeric, ValToDouble(GetText(TSSectionDetail.Rows(j).Cells(p).Body)), -9999))
                         ' The first column holding a non-negative number marks where the hour
                         ' columns start, and the grand-total label goes one cell to its left.
                         If CellValue >= 0 And ColPositionHoursStart = -1 Then
                             ColPositionHoursStart = p
                         End If
-                        If IsNumeric(TSSectionDetail.Rows(j).Cells(p).Body.Text) Then
-                            ColHrsTotal(p) += CellValue
-                        End If
+                        If CellIsNumeric Then ColHrsTotal(p) += CellValue
                     End If
                 Next p
             Next j

@@ -71,12 +71,11 @@ Partial Public Module modConvertToPrintableData
             HeadingRow.Cells.AddText(TotalHeading2, enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
         End If
 
-        If _comodFiles.GlobalSettings.DollarsOnTSSummary Then
-            If AddExportPreTaxHoursTotal Then
-                HeadingRow.Cells.AddText(DollarsHeading, enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
-            End If
-        End If
-        If Not _comodFiles.GlobalSettings.DollarsOnTSSummary AndAlso Not ShowJobSummary AndAlso IncludeTotalsRow AndAlso AddExportPreTaxHoursTotal Then
+        ' The heading and the footer both use this, so the footer gets a dollars cell only when the
+        ' heading has one.
+        Dim ShowDollars As Boolean = (_comodFiles.GlobalSettings.DollarsOnTSSummary AndAlso AddExportPreTaxHoursTotal) OrElse _
+                                     (Not ShowJobSummary AndAlso IncludeTotalsRow AndAlso AddExportPreTaxHoursTotal)
+        If ShowDollars Then
             HeadingRow.Cells.AddText(DollarsHeading, enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
         End If
 
@@ -222,11 +221,6 @@ Partial Public Module modConvertToPrintableData
             SpacerRow.Cells.AddText("", enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
             SpacerRow.Cells.AddText("", enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)
         End If
-
-        ' This repeats the two heading conditions for the dollars column, so the footer gets a
-        ' dollars cell only when the heading has one.
-        Dim ShowDollars As Boolean = (_comodFiles.GlobalSettings.DollarsOnTSSummary AndAlso AddExportPreTaxHoursTotal) OrElse _
-                                     (Not ShowJobSummary AndAlso IncludeTotalsRow AndAlso AddExportPreTaxHoursTotal)
 
         If ShowDollars Then
             SpacerRow.Cells.AddText("", enumTextAlignment.MiddleCentre, clPrintData.enumBorders.All, clPrintData.enumBorders.All, False, Nothing)

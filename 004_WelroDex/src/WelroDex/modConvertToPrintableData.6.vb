@@ -32,6 +32,7 @@ Partial Public Module modConvertToPrintableData
         Dim ws2 As String
         Dim TotalHours As Single
         Dim RateSource As String
+        Dim PaidHoursCell As Integer
 
         x = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
         PayrollCode = ""
@@ -83,6 +84,7 @@ Partial Public Module modConvertToPrintableData
 
         ' These two placeholder cells are written in place after the column loop, once the total
         ' and paid hours are known.
+        PaidHoursCell = x.Cells.Count
         If BaseAndTimes Then
             x.Cells.AddText("")
             x.Cells.AddText("")
@@ -192,13 +194,13 @@ Partial Public Module modConvertToPrintableData
                 ws2 = CStr(ConcatArray(New String() {CStr(LookupString(32352)), CStr(FormatValue(TotalWage, LookupString(17134))), StringTable.StringTable.GetMessageText(44902), ws2, CStr(LookupString(245952))}))
             End If
             If BaseAndTimes Then
-                SetText(x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 4, 3)).Body, ws2)
+                SetText(x.Cells(PaidHoursCell + 1).Body, ws2)
             Else
                 x.Cells.AddText(ws2)
             End If
         Else
             If BaseAndTimes Then
-                x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 4, 3)).Body.Text = CStr(LookupString(25248))
+                x.Cells(PaidHoursCell + 1).Body.Text = CStr(LookupString(25248))
             Else
                 x.Cells.AddText(StringTable.StringTable.GetMessageText(25248))
             End If
@@ -206,9 +208,9 @@ Partial Public Module modConvertToPrintableData
 
         If BaseAndTimes Then
             If TotalHoursPaid <> 0 Then
-                SetText(x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 3, 2)).Body, Format(TotalHoursPaid, CStr(LookupString(134282))))
+                SetText(x.Cells(PaidHoursCell).Body, Format(TotalHoursPaid, CStr(LookupString(134282))))
             Else
-                SetText(x.Cells(If(_comodFiles.GarviDex.PayrollCodeOnTSCSV, 3, 2)).Body, StringTable.StringTable.GetMessageText(25248))
+                SetText(x.Cells(PaidHoursCell).Body, StringTable.StringTable.GetMessageText(25248))
             End If
         Else
             If TotalHoursPaid <> 0 Then

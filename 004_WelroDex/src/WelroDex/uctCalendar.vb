@@ -584,14 +584,10 @@ Public Class uctCalendar
                 End If
 
                 If IsInSelection(Col, Row) Then
-                    CellBrush = New SolidBrush(mHighlightColour)
+                    CellBrush = mHighlightDateBrush
                 End If
 
                 gr.FillRectangle(CellBrush, CellLeft + 1, CellTop + 1, CellW - 1, CellH - 1)
-
-                If IsInSelection(Col, Row) Then
-                    CellBrush.Dispose()
-                End If
 
                 ' Staff on leave
                 If _CountOfOnLeave IsNot Nothing Then

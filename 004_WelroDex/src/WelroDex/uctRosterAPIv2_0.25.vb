@@ -72,8 +72,9 @@ Partial Class uctRosterAPIv2_0
 
                                 ' A role is looked up through the staff member's pay group. With
                                 ' no staff code, NewShift stays -1 and no leave check is made.
-                                If .StaffCode <> "" AndAlso GetStaffIndex(RosterHelpers.CurrentStaff, .StaffCode, True) <> -1 Then
-                                    NewShift = PGp.IndexOfRole(.Splits(x).Role, RosterHelpers.CurrentStaff(GetStaffIndex(RosterHelpers.CurrentStaff, .StaffCode, True)).PayGroup)
+                                If .StaffCode <> "" Then
+                                    Dim iStaff As Integer = GetStaffIndex(RosterHelpers.CurrentStaff, .StaffCode, True)
+                                    If iStaff <> -1 Then NewShift = PGp.IndexOfRole(.Splits(x).Role, RosterHelpers.CurrentStaff(iStaff).PayGroup)
                                 End If
 
                                 If NewShift <> -1 Then

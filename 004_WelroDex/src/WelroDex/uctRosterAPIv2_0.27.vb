@@ -64,7 +64,10 @@ Partial Friend Class uctRosterAPIv2_0
                         Dim RoleIndex As Integer = -1
 
                         If SplitCopy.Role <> "" Then
-                            If ShiftCopyFrom.StaffCode <> "" AndAlso App.RosterHelpers.CurrentStaff.IndexOf(ShiftCopyFrom.StaffCode, True) <> -1 Then RoleIndex = GroupPayRate.IndexOfRole(ShiftCopyFrom.Splits(j).Role, App.RosterHelpers.CurrentStaff(App.RosterHelpers.CurrentStaff.IndexOf(ShiftCopyFrom.StaffCode, True)).PayGroup)
+                            If ShiftCopyFrom.StaffCode <> "" Then
+                                Dim iStaff As Integer = App.RosterHelpers.CurrentStaff.IndexOf(ShiftCopyFrom.StaffCode, True)
+                                If iStaff <> -1 Then RoleIndex = GroupPayRate.IndexOfRole(ShiftCopyFrom.Splits(j).Role, App.RosterHelpers.CurrentStaff(iStaff).PayGroup)
+                            End If
 
                             If RoleIndex <> -1 Then
                                 If GroupPayRate.Roles(RoleIndex).IsLeave Then
