@@ -93,8 +93,6 @@ Partial Public Class frmSalesSettings
                 cmbDepttoLink.SelectedValue = tmpstring
             End If
             _initializing = False
-            RemoveHandler cmbDepttoLink.SelectedIndexChanged, AddressOf cmbDepttoLink_SelectedIndexChanged
-            AddHandler cmbDepttoLink.SelectedIndexChanged, AddressOf cmbDepttoLink_SelectedIndexChanged
         End If
     End Sub
 
@@ -136,7 +134,6 @@ Partial Public Class frmSalesSettings
                 Me.Width = 888
             End If
             Me.PerformLayout()
-            ControlTools.ControlLayout.ResumeDrawing(Me)
         Else
             Me.pnldeptlinks.Visible = False
             If AppSettings.ControlHelpers.CaptureInProgress Then
@@ -157,8 +154,8 @@ Partial Public Class frmSalesSettings
                 h += 80
                 Me.Height = h
             End If
-            ControlTools.ControlLayout.ResumeDrawing(Me)
         End If
+        ControlTools.ControlLayout.ResumeDrawing(Me)
     End Sub
 
     Private Sub DefaultDeptChanged(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -101,7 +101,6 @@ Public Class frmSampleNewReport
 			CountryName = My.Application.CommandLineArgs(4)
 		End If
 
-		Try
 			Dim SortedSites As New SortedList(Of String, String) 'This is meent to be fullsitename and sitename
 
 			'NOW CYCLE THROUGH THE LIST
@@ -223,10 +222,6 @@ Public Class frmSampleNewReport
 					End If
 				Next
 			Next
-
-		Catch E As Exception
-			Throw
-		End Try
 
 		' Count is totalled per group and Age is averaged. Both are shown as whole numbers.
 		Dim CountColumn As clGRidActions.ClColumnProperties = GridActions.addColumn("Count", True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)

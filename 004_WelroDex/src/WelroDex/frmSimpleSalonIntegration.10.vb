@@ -92,12 +92,11 @@ Partial Public Class frmSimpleSalonIntegration
         Dim credentials As clGarviDexSettings = ExternalInterfaces.BridatoData.devReadGarvidex(s.SiteCode)
         Dim Garvidex_Old = _comodMain.Clone(_comodFiles.GarviDex)
         Dim ResObj = (New SimpleSalonAPI(s, credentials)).getSSRosterTypesList(False)
+        _comodFiles.GarviDex = Garvidex_Old
         If TypeOf ResObj Is SimpleSalonAPI.SSError Then
-            _comodFiles.GarviDex = Garvidex_Old
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "" & CType(ResObj, SimpleSalonAPI.SSError).NiceMessage(), MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
         End If
-        _comodFiles.GarviDex = Garvidex_Old
 
         Dim s2 As New List(Of String)
         ' Allowance names, excluding inactive allowances.

@@ -137,14 +137,13 @@ Partial Public Class hrstatistics
         ' Chart painting stays off during the prompt and printing, and is turned back on in both
         ' exit paths.
         EnableChartPaint(False)
+        Try
         sMessage = "These reports will be run using the horizontal margins only, and may print across page breaks"
         If MessageDialogs.MessageBoxCompat.ShowMessage(Me, sMessage, MsgBoxStyle.YesNo, Nothing) = Windows.Forms.DialogResult.No Then
-            EnableChartPaint(True)
             Exit Sub
         End If
         scale = C1.Win.C1Chart.PrintScaleEnum.ScaleToFit
         ps = New PageSettings()
-        Try
         For i = 0 To Me.tcReports.TabPages.Count - 1
             Tb = tcReports.TabPages(i)
             ' Every printed tab must hold a control at index 0, or Controls(0) throws.

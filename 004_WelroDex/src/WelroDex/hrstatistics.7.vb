@@ -44,7 +44,6 @@ Partial Public Class hrstatistics
         Dim tp As TabPage
         Dim ch As Object
         Dim cht As Object
-        Dim fbd As FolderBrowserDialog
         Dim path As String
         Dim result As String
         Dim rec As Rectangle
@@ -52,25 +51,22 @@ Partial Public Class hrstatistics
 
         ' Every exit path below turns chart painting back on.
         Me.EnableChartPaint(False)
+        Try
         msg = StringTable.StringTable.GetMessageText(519792)
 
         If MessageDialogs.MessageBoxCompat.ShowMessage(Me, msg, MsgBoxStyle.YesNo, Nothing) = DialogResult.No Then
-            Me.EnableChartPaint(True)
             Exit Sub
         End If
 
-        fbd = New FolderBrowserDialog
         path = ""
-        If fbd.ShowDialog() <> DialogResult.OK Then
-            fbd.Dispose()
-            Me.EnableChartPaint(True)
-            Exit Sub
-        End If
-        'fbd.SelectedPath contains the user selected folder
-        path = fbd.SelectedPath
-        fbd.Dispose()
+        Using fbd As New FolderBrowserDialog
+            If fbd.ShowDialog() <> DialogResult.OK Then
+                Exit Sub
+            End If
+            'fbd.SelectedPath contains the user selected folder
+            path = fbd.SelectedPath
+        End Using
 
-        Try
         For i As Integer = 0 To Me.tcReports.TabPages.Count - 1
             tp = Me.tcReports.TabPages(i)
             ' Only the first control on each tab is checked, so each tab must hold at least one

@@ -4,10 +4,8 @@ Namespace WelroDex
 Partial Public Class uctBudget
     Inherits System.Windows.Forms.UserControl
 
-    Private _skipTotals As Boolean
-
 #Region "Grid"
-    Private Sub SetGridStyle()
+    Private Sub SetGridStyle(Optional addTotals As Boolean = True)
         Dim intRow As Integer
         Dim p As Integer
 
@@ -23,7 +21,7 @@ Partial Public Class uctBudget
 
         ' Totals are added before styling so the shading loop can skip their node rows and
         ' AutoSizeCols measures them too.
-        If Not _skipTotals Then
+        If addTotals Then
             ShowTotals()
         End If
 
@@ -184,12 +182,7 @@ Partial Public Class uctBudget
     ''' Row order has changed, so shading by row index is applied again.
     ''' </summary>
     Public Sub grdCosting_AfterSort(sender As Object, e As C1.Win.C1FlexGrid.SortColEventArgs)
-        _skipTotals = True
-        Try
-            SetGridStyle()
-        Finally
-            _skipTotals = False
-        End Try
+        SetGridStyle(False)
 
     End Sub
 

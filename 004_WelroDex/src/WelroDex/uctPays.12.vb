@@ -28,24 +28,22 @@ Partial Class uctPays
         If mPays.Days(GetCurrentDayIndex()).Rows.Count > 0 Then
             For I = 0 To mPays.Days(GetCurrentDayIndex()).Rows.Count - 1
                 For J = 0 To mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits.Count - 1
-                    If mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits.Count > 0 Then
-                        oSplit = mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits(J)
-                        If oSplit.Span.StartTime <> oSplit.Span.EndTime Then
-                            ' An empty department filter lets every department count.
-                            If NewDepartmentFilter.Count > 0 Then
-                                If GetDepartmentFilter().Contains(oSplit.Department) Then
-                                    lUseHours += 1
-                                    ' This leaves only the split loop, so each row adds at most
-                                    ' one to the count.
-                                    Exit For
-                                End If
-                            Else
+                    oSplit = mPays.Days(GetCurrentDayIndex()).Rows(I).PaidSplits(J)
+                    If oSplit.Span.StartTime <> oSplit.Span.EndTime Then
+                        ' An empty department filter lets every department count.
+                        If NewDepartmentFilter.Count > 0 Then
+                            If GetDepartmentFilter().Contains(oSplit.Department) Then
                                 lUseHours += 1
+                                ' This leaves only the split loop, so each row adds at most
+                                ' one to the count.
                                 Exit For
                             End If
+                        Else
+                            lUseHours += 1
+                            Exit For
                         End If
-                        oSplit = Nothing
                     End If
+                    oSplit = Nothing
                 Next
             Next
         End If

@@ -89,9 +89,6 @@ Partial Friend Class uctRosterAPIv2_0
 
                 If RowIndex >= mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts.Count OrElse RowIndex = -1 Then
                     mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts.Add(New ObsaTo.Core.Roster.Shift)
-                End If
-
-                If RowIndex = -1 OrElse RowIndex >= mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts.Count Then
                     ' RowIndex is pointed at the new row so later splits in this call join the
                     ' same shift instead of adding more rows.
                     RowIndex = mRoster.Days(App.RosterHelpers.RosterDate.AddDays(DayIndex)).Shifts.Count - 1
