@@ -169,7 +169,7 @@ Partial Public Class Core
                                     ' 1970-01-02 00:00 UTC, shown in local time. No digits before
                                     ' the comma makes Double.Parse throw.
                                     Dim oDate = New DateTime(1970, 1, 1)
-                                    oDate = oDate.AddSeconds(Double.Parse(CStr(oBuilder.ToString)))
+                                    oDate = oDate.AddSeconds(Double.Parse(oBuilder.ToString))
                                     Return oDate.ToLocalTime
 
                                 Case "0"c, "1"c, "2"c, "3"c, "4"c, "5"c, "6"c, "7"c, "8"c, "9"c

@@ -27,7 +27,7 @@ Partial Public Class Core
             If ObjectType.BaseType.Name <> "Object" Then
               Dim BaseTypeJSON As String = ""
               'then serialise base type
-              SerialiseJSONNode(ForMongoDB, BaseTypeJSON, ToSerialise, ObjectType.BaseType, CType(EmptyObject, Object), DoNotSerialiseFieldNames)
+              SerialiseJSONNode(ForMongoDB, BaseTypeJSON, ToSerialise, ObjectType.BaseType, EmptyObject, DoNotSerialiseFieldNames)
               If BaseTypeJSON <> "" Then
                 JSON &= If(JSON = "", "", ",") & BaseTypeJSON
               End If
