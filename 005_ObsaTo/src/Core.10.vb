@@ -323,8 +323,7 @@ Partial Public Class Core
             ' There is no Refresh parameter and no warnings are returned, so the caller's copies
             ' stay as they were after a save.
             Dim Params As New Query("Update", sJSON, "LocationId", nLocationId)
-            Dim bSuccess As Boolean = SendAPIQuery(RequestType.Post, AuditDescription, Client, "LocOpts", oResult, Params, outError)
-            Return bSuccess
+            Return SendAPIQuery(RequestType.Post, AuditDescription, Client, "LocOpts", oResult, Params, outError)
         End If
     End Function
 

@@ -274,8 +274,7 @@ Partial Public Class Core
             ' passed back as IfMatch to PostToFlare.
             outETag = response.Headers("ETag")
 
-            Dim responseFromServer As String = reader.ReadToEnd()
-            outResponse = responseFromServer
+            outResponse = reader.ReadToEnd()
 
             reader.Close()
             response.Close()
