@@ -2,7 +2,7 @@ Imports System.IO
 Imports ClosedXML.Excel
 Imports WelroDex
 
-''' <summary>Job 25: accruals imported from an Excel workbook, through the program's own import class.</summary>
+''' <summary>Accruals imported from an Excel workbook, through the program's own import class.</summary>
 Public Class AccrualImportTests
 
     <Fact>

@@ -88,7 +88,7 @@ Public Class AwardEngineTests
         Return If(day = -1, row.GetSplitColumnMinutes(col), row.GetSplitColumnMinutes(col, day))
     End Function
 
-    ' ---- one test a job ----
+    ' ---- tests ----
 
     <Fact>
     Public Sub EndOfDayFillsTheDayFromTheRosterForCurrentStaff()

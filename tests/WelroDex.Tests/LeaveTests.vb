@@ -1,7 +1,7 @@
 Imports ObsaTo
 Imports WelroDex
 
-''' <summary>Leave (job 34), availability (job 15) and public holidays (job 41) through the program's own classes.</summary>
+''' <summary>Leave, availability and public holidays through the program's own classes.</summary>
 Public Class LeaveTests
 
     Private Shared ReadOnly Monday As New Date(2025, 3, 3)
@@ -25,9 +25,9 @@ Public Class LeaveTests
         Return ph
     End Function
 
-    ' ---- one test a job ----
+    ' ---- tests ----
 
-    ''' <summary>Job 34: a rebooked day replaces the old one; the leave view sums a member's minutes for the dates, by leave type.</summary>
+    ''' <summary>A rebooked day replaces the old one; the leave view sums a member's minutes for the dates, by leave type.</summary>
     <Fact>
     Public Sub LeaveCalendarRebooksADayAndSumsAMembersLeaveByType()
         Dim leave As New clsLeaveDates
@@ -41,7 +41,7 @@ Public Class LeaveTests
         Assert.Equal(480.0F, leave.getLeaveMinsbyStaffCode("7", Monday, Monday, ""))
     End Sub
 
-    ''' <summary>Job 41: a day whose business hours run past midnight takes in the next day's public holiday from midnight.</summary>
+    ''' <summary>A day whose business hours run past midnight takes in the next day's public holiday from midnight.</summary>
     <Fact>
     Public Sub PublicHolidayOfTheNextDayCountsFromMidnightWhenTradingRunsLate()
         Dim gd As New Core.GarviDexSettings
@@ -54,7 +54,7 @@ Public Class LeaveTests
         Assert.Empty(WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.GetPHPartsForDay(Monday, Hols(Monday.AddDays(1), 0, 24), New Core.PubHols, False, gd))
     End Sub
 
-    ''' <summary>Job 15: availability edited in the program's form is saved as the API's item and read back unchanged.</summary>
+    ''' <summary>Availability edited in the program's form is saved as the API's item and read back unchanged.</summary>
     <Fact>
     Public Sub AvailabilityEntryRoundTripsThroughTheApiItem()
         _comodFiles.GarviDex = New clGarviDexSettings
@@ -70,7 +70,7 @@ Public Class LeaveTests
         Assert.Equal(modEnums.enmAvailTypes.ANY_TIME, back.rawDays(2).AvailabilityType)
     End Sub
 
-    ''' <summary>Jobs 15 and 34: a leave request's collisions list other staff on leave those days, not the requester's own leave.</summary>
+    ''' <summary>A leave request's collisions list other staff on leave those days, not the requester's own leave.</summary>
     <Fact>
     Public Sub LeaveRequestCollisionsLeaveOutTheRequestersOwnLeave()
         _comodMain.gLeaveDates = New clsLeaveDates
@@ -106,7 +106,7 @@ Public Class LeaveTests
         Assert.False(WelroDex.PubHolsUtilsv2_0.modAPIPubHolsv2_0.IsPubHol(Hols(Monday, 0, 24), New Core.PubHols, Monday.AddDays(1)))
     End Sub
 
-    ''' <summary>Job 34: leave dated the day before the calendar's first day has no column; the days after it are still counted.</summary>
+    ''' <summary>Leave dated the day before the calendar's first day has no column; the days after it are still counted.</summary>
     <Fact>
     Public Sub LeaveCalendarCountsPastLeaveDatedTheDayBeforeItsStart()
         _comodMain.gLeaveDates = New clsLeaveDates

@@ -2,7 +2,7 @@ Imports ObsaTo
 Imports WelroDex
 
 ''' <summary>
-''' Log in, log out and back in (job 2) and switch site (job 3) against the vendor API stand-in.
+''' Log in, log out and back in and switch site against the vendor API stand-in.
 ''' The sign-in request itself (CreateAccessFromUserLogin, RequestAuthDetails, CreateMFAToken,
 ''' SetMFAKey, RequestPasswordReset) and the saved-logins file (LocationOptionsFile) are named
 ''' only by hidden text and are not run here.
@@ -26,7 +26,7 @@ Public Class LoginSiteTests
         End Try
     End Sub
 
-    ''' <summary>Job 2: the MFA token remembered at one login is read back from the location settings at the next start and signs the user's API connection in, as LoginForm.doLogin hands it on.</summary>
+    ''' <summary>The MFA token remembered at one login is read back from the location settings at the next start and signs the user's API connection in, as LoginForm.doLogin hands it on.</summary>
     <Fact>
     Public Sub RememberedMfaTokenSignsTheNextLoginIn()
         KeepingSettings(
@@ -49,7 +49,7 @@ Public Class LoginSiteTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 3: switching from the cafe to the bar (LoadSite as frmNewLookMain.CheckSiteAccess calls it, with no form to lock: DoProcess's form lock stops on hidden text) moves the session to the bar and loads the bar's settings.</summary>
+    ''' <summary>Switching from the cafe to the bar (LoadSite as frmNewLookMain.CheckSiteAccess calls it, with no form to lock: DoProcess's form lock stops on hidden text) moves the session to the bar and loads the bar's settings.</summary>
     <Fact>
     Public Sub SwitchingSiteLoadsTheOtherSitesSettings()
         WithApi(
@@ -109,7 +109,7 @@ Public Class LoginSiteTests
         Assert.Equal(1, loc.rawMFATokens.Count)
     End Sub
 
-    ''' <summary>Job 2: a time-stamped copy of the location settings (name.+yyMMddHHmmss) is found as the newest one, as ReadLocationSettings' ReadTheObject resolves the name.</summary>
+    ''' <summary>A time-stamped copy of the location settings (name.+yyMMddHHmmss) is found as the newest one, as ReadLocationSettings' ReadTheObject resolves the name.</summary>
     <Fact>
     Public Sub TimeStampedLocationSettingsAreFoundAsTheNewestCopy()
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath, "stamped-" & Guid.NewGuid.ToString("N"))

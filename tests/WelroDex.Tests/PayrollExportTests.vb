@@ -3,7 +3,7 @@ Imports ObsaTo
 Imports WelroDex
 
 ''' <summary>
-''' Payroll export (job 21) as the program joins it: the submitted timesheet converted for printing,
+''' Payroll export as the program joins it: the submitted timesheet converted for printing,
 ''' then TimesheetExport.ExportHelpers.RunPayrollExport, which hands it to PayrollExporter.PerformExport,
 ''' which asks DialogLauncher.PayrollDatabaseFactory for the format's clDB_ class and writes its file.
 ''' </summary>
@@ -150,7 +150,7 @@ Public Class PayrollExportTests
         t.GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly).Invoke(target, {target, EventArgs.Empty})
     End Sub
 
-    ''' <summary>Job 21: a file format's export as the submit to file runs it, PaySauce CSV.</summary>
+    ''' <summary>A file format's export as the submit to file runs it, PaySauce CSV.</summary>
     <Fact>
     Public Sub PaySauceCsvHoldsEachDaysHoursUnderTheMappedCategory()
         Dim dir = TempDir()
@@ -198,7 +198,7 @@ Public Class PayrollExportTests
         _comodMain.gLeaveDates = New clsLeaveDates
     End Sub
 
-    ''' <summary>Job 36: the calendar of the staff's unavailability, one event a day, written to the file.</summary>
+    ''' <summary>The calendar of the staff's unavailability, one event a day, written to the file.</summary>
     <Fact>
     Public Sub VcalFileHoldsAnEventForEachUnavailableDay()
         Dim dir = TempDir()
@@ -239,7 +239,7 @@ Public Class PayrollExportTests
     End Sub
 
     ''' <summary>
-    ''' Job 26: the employee-type mappings listed and saved by frmAttache (its grid filled on Shown, read
+    ''' The employee-type mappings listed and saved by frmAttache (its grid filled on Shown, read
     ''' back on OK), then used as the staff import uses them to place an employee in a pay group.
     ''' </summary>
     <Fact>
@@ -261,7 +261,7 @@ Public Class PayrollExportTests
     End Sub
 
     ''' <summary>
-    ''' Job 30, as far as it runs here: opening the staff export lists the user's site, ticked, and
+    ''' As far as it runs here: opening the staff export lists the user's site, ticked, and
     ''' the fields to export, brings the form back on screen, and leaves Save off until a staff list
     ''' is loaded (loading reads each site's files from the vendor API; saving goes through a save dialog).
     ''' </summary>

@@ -3,7 +3,7 @@ Imports ObsaTo
 Imports WelroDex
 
 ''' <summary>
-''' Publish, email, print and payroll-reallocation jobs (10, 11, 13, 28) through the modules and
+''' Publish, email, print and payroll-reallocation jobs through the modules and
 ''' classes their forms call.
 ''' </summary>
 Public Class PrintPublishTests
@@ -83,9 +83,9 @@ Public Class PrintPublishTests
         Return CType(f.GetType.GetMethod(getter, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(f, Nothing), Drawing.Printing.PrintDocument)
     End Function
 
-    ' ---- one test a job ----
+    ' ---- tests ----
 
-    ''' <summary>Job 10: a roster published to the portal (SetPublishedRoster) is read back from the vendor API as the published snapshot, every day marked published, with its departments.</summary>
+    ''' <summary>A roster published to the portal (SetPublishedRoster) is read back from the vendor API as the published snapshot, every day marked published, with its departments.</summary>
     <Fact>
     Public Sub PublishedRosterIsReadBackAsTheSnapshot()
         Settings()
@@ -108,7 +108,7 @@ Public Class PrintPublishTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 10: when a roster is published to the portal by department and the roster named none, the departments dialog lets the user confirm the departments ticked.</summary>
+    ''' <summary>When a roster is published to the portal by department and the roster named none, the departments dialog lets the user confirm the departments ticked.</summary>
     <Fact>
     Public Sub PortalPublishDepartmentsDialogConfirmsTheTickedOnes()
         Settings()
@@ -145,7 +145,7 @@ Public Class PrintPublishTests
         Assert.Equal({"1"}, helper.ChangedShifts.Keys)
     End Sub
 
-    ''' <summary>Job 11: the emailed roster (clHoursRoster, as frmEmailRoster fills it) gives the member's shift as a calendar event and its times in the message, and goes out for the departments chosen.</summary>
+    ''' <summary>The emailed roster (clHoursRoster, as frmEmailRoster fills it) gives the member's shift as a calendar event and its times in the message, and goes out for the departments chosen.</summary>
     <Fact>
     Public Sub EmailedRosterCarriesTheShiftAsACalendarEvent()
         Dim staff = Settings()
@@ -171,7 +171,7 @@ Public Class PrintPublishTests
         Assert.Equal({"Bar"}, CType(Run("App.RosterHelpers", "FilterDepartmentsForUser", New List(Of String) From {"Bar"}), List(Of String)))
     End Sub
 
-    ''' <summary>Job 13: the printed roster (ConvertRosterData, as the roster print helper builds it) holds the member's shift, and the roster print form draws it on one page.</summary>
+    ''' <summary>The printed roster (ConvertRosterData, as the roster print helper builds it) holds the member's shift, and the roster print form draws it on one page.</summary>
     <Fact>
     Public Sub PrintedRosterHoldsTheShiftOnOnePage()
         Dim staff = Settings()
@@ -190,7 +190,7 @@ Public Class PrintPublishTests
         End Using
     End Sub
 
-    ''' <summary>Job 13: a roster week printed one week before a 4-week rotation starts is headed as rotation week 4, counting back through the cycle.</summary>
+    ''' <summary>A roster week printed one week before a 4-week rotation starts is headed as rotation week 4, counting back through the cycle.</summary>
     <Fact>
     Public Sub PrintedRosterBeforeTheRotationStartCountsBackThroughTheCycle()
         Dim staff = Settings()
@@ -203,7 +203,7 @@ Public Class PrintPublishTests
         Assert.Contains("Roster Week: Week 4", data.Sections(0).Title)
     End Sub
 
-    ''' <summary>Job 13: the printed timesheet's notes section (ConvertSubmittedTimesheetData, as the timesheet form prints it) dates each day's note by day name, day and month.</summary>
+    ''' <summary>The printed timesheet's notes section (ConvertSubmittedTimesheetData, as the timesheet form prints it) dates each day's note by day name, day and month.</summary>
     <Fact>
     Public Sub PrintedTimesheetNotesAreDatedByDayAndMonth()
         Dim staff = Settings()
@@ -218,7 +218,7 @@ Public Class PrintPublishTests
         End Using
     End Sub
 
-    ''' <summary>Job 28: reallocation collates a member's timesheet fortnight and moves the row only when it holds paid minutes or adjustments.</summary>
+    ''' <summary>Reallocation collates a member's timesheet fortnight and moves the row only when it holds paid minutes or adjustments.</summary>
     <Fact>
     Public Sub ReallocationMovesRowsWithPaidMinutesAndAdjustments()
         Dim ts As New Core.Timesheet(Monday, Monday.AddDays(13))

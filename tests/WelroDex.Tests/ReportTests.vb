@@ -2,7 +2,7 @@ Imports System.Data
 Imports WelroDex
 
 ''' <summary>
-''' Job 38: the report generator. Reports are opened as the reports menu opens them
+''' The report generator. Reports are opened as the reports menu opens them
 ''' (frmConsolidatedReports2.LoadForm: LoadSteps, then Show), each wizard step on a docking tab page,
 ''' the last page running the report into its grid (FlexGroupControl).
 ''' </summary>

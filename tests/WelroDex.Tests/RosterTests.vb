@@ -3,7 +3,7 @@ Imports ObsaTo
 Imports WelroDex
 
 ''' <summary>
-''' Roster, alert, timesheet and clock jobs (5-9, 14, 16-18, 20) through the program's own
+''' Roster, alert, timesheet and clock jobs through the program's own
 ''' calculations, forms and API modules. Many are Friend (modules without Public), so they are
 ''' reached by reflection on the program's assembly.
 ''' </summary>
@@ -71,9 +71,9 @@ Public Class RosterTests
         _comodFiles.Depts = New clDepartments
     End Sub
 
-    ' ---- one test a job ----
+    ' ---- tests ----
 
-    ''' <summary>Job 5: the staff column of the week editor (uctRosterAPIv2_0) sums a member's shifts, less breaks.</summary>
+    ''' <summary>The staff column of the week editor (uctRosterAPIv2_0) sums a member's shifts, less breaks.</summary>
     <Fact>
     Public Sub WeekEditorStaffHoursTakeABreakOffEachLongSplit()
         Dim d = Day(Shift("7", Split(0, 8, 14), Split(0, 15, 18)), Shift("8", Split(0, 8, 17)), Shift("7", Split(0, 19, 21)))
@@ -82,7 +82,7 @@ Public Class RosterTests
         Assert.Equal(0L, Run(Calc, "MinutesRosteredForNamedStaff", d, "", New List(Of String), True, 300, 30))
     End Sub
 
-    ''' <summary>Job 8: the sales/budget view's rostered hours of a department count only the roles worked hours count.</summary>
+    ''' <summary>The sales/budget view's rostered hours of a department count only the roles worked hours count.</summary>
     <Fact>
     Public Sub BudgetHoursOfADepartmentCountOnlyCountedRoles()
         Dim d = Day(Shift("1", Split(0, 8, 12, "Shop", "Sales"), Split(0, 12, 14, "Shop", "Trainee")), Shift("2", Split(0, 9, 10, "Shop"), Split(0, 9, 17, "Bar", "Sales")))
@@ -90,7 +90,7 @@ Public Class RosterTests
         Assert.Equal(750L, Run(Calc, "TotalMinutesForRoleAndDepartment", d, "", New List(Of String) From {"Sales"}, True, 300, 30))
     End Sub
 
-    ''' <summary>Job 9: coverage counts the hours rostered within each hour of the day.</summary>
+    ''' <summary>Coverage counts the hours rostered within each hour of the day.</summary>
     <Fact>
     Public Sub CoverageCountsTheRosteredPartOfAnHour()
         Dim d = Day(Shift("1", Split(0, 8.5, 12)), Shift("2", Split(0, 9.25, 9.75)), Shift("3", Split(0, 7, 17, "Bar")))
@@ -98,7 +98,7 @@ Public Class RosterTests
         Assert.Equal(0.5F, Run(Calc, "OverlapHoursForRoleAndDepartment", d, Monday.AddHours(8), "Shop", New List(Of String)))
     End Sub
 
-    ''' <summary>Job 6: the create wizard suggests the week after the last roster and takes it as the new roster's start.</summary>
+    ''' <summary>The create wizard suggests the week after the last roster and takes it as the new roster's start.</summary>
     <Fact>
     Public Sub CreateRosterWizardStartsTheWeekAfterTheLastRoster()
         Settings()
@@ -110,7 +110,7 @@ Public Class RosterTests
         End Using
     End Sub
 
-    ''' <summary>Job 7: a template saved to the vendor API (the stand-in) is read back by name with its shifts.</summary>
+    ''' <summary>A template saved to the vendor API (the stand-in) is read back by name with its shifts.</summary>
     <Fact>
     Public Sub TemplateIsSavedAndReadBackByNameFromTheApi()
         WithApi(Sub(api)
@@ -125,7 +125,7 @@ Public Class RosterTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 16: end of day marks a worked shift whose paid minutes differ from the rostered ones (rostered less the break).</summary>
+    ''' <summary>End of day marks a worked shift whose paid minutes differ from the rostered ones (rostered less the break).</summary>
     <Fact>
     Public Sub EndOfDayComparesPaidMinutesWithRosteredLessBreak()
         Dim rostered = Shift("1", Split(0, 8, 14))
@@ -141,7 +141,7 @@ Public Class RosterTests
         Assert.Equal(330, WelroDex.RosterUtilsv2_0._Shift.modAPIShift.MinutesRostered(sales, shop, New List(Of String), True, 300, 30))
     End Sub
 
-    ''' <summary>Job 17: an adjustment typed against a column the member's pay group uses is kept on the timesheet.</summary>
+    ''' <summary>An adjustment typed against a column the member's pay group uses is kept on the timesheet.</summary>
     <Fact>
     Public Sub AdjustmentOfAUsedColumnIsKeptOnTheTimesheet()
         Settings()
@@ -163,7 +163,7 @@ Public Class RosterTests
         Assert.Equal(1.5F, WelroDex.TimesheetUtilsv2_0._Adjustment.modAPIAdjustment.Hours(ts.Adjustments("1"), 0))
     End Sub
 
-    ''' <summary>Job 18: a clock-out after midnight is edited as 25:30 of its day and saved back as the next day's 01:30.</summary>
+    ''' <summary>A clock-out after midnight is edited as 25:30 of its day and saved back as the next day's 01:30.</summary>
     <Fact>
     Public Sub ClockTimeAfterMidnightKeepsItsDayThroughTheEditor()
         Dim api As New Core.ClockTimes.ClockTime With {.Time = Monday.AddDays(1).AddHours(1.5), .GPSxTimes100000 = -3781234, .Department = "Bar", .LocID = 4}
@@ -173,7 +173,7 @@ Public Class RosterTests
         Assert.Equal({api.Time, api.GPSxTimes100000, api.LocID}, {CObj(back.Time), CObj(back.GPSxTimes100000), CObj(back.LocID)})
     End Sub
 
-    ''' <summary>Job 20: the clock-on CSV merge lists the CSV files of the folder and previews the ticked ones joined.</summary>
+    ''' <summary>The clock-on CSV merge lists the CSV files of the folder and previews the ticked ones joined.</summary>
     <Fact>
     Public Sub ClockOnCsvMergePreviewsTheTickedFilesJoined()
         Settings()
@@ -200,7 +200,7 @@ Public Class RosterTests
     End Sub
 
     ''' <summary>
-    ''' Job 20: resequencing imported clock times (clAddClockTimes, two weeks loaded, business hours
+    ''' Resequencing imported clock times (clAddClockTimes, two weeks loaded, business hours
     ''' 06:00 to 07:00 next day, the default shift limit) moves a shift's clock-out after midnight
     ''' back to its clock-in's day, in the middle of a week.
     ''' </summary>
@@ -230,7 +230,7 @@ Public Class RosterTests
         Assert.True(weeks(0).touched)
     End Sub
 
-    ''' <summary>Job 14: the roster's alerts name a shift outside the member's availability and the week past their maximum hours.</summary>
+    ''' <summary>The roster's alerts name a shift outside the member's availability and the week past their maximum hours.</summary>
     <Fact>
     Public Sub RosterAlertsNameUnavailableShiftsAndHoursOverTheMaximum()
         Settings()
@@ -268,7 +268,7 @@ Public Class RosterTests
         Assert.Equal(2, over.RosterDates.Count)
     End Sub
 
-    ''' <summary>Job 14: with all sites loaded, the roster's alerts read a member's availability at a site without their payroll code by their own code, not by the code matched at the site before.</summary>
+    ''' <summary>With all sites loaded, the roster's alerts read a member's availability at a site without their payroll code by their own code, not by the code matched at the site before.</summary>
     <Fact>
     Public Sub AllSitesAvailabilityIgnoresTheCodeMatchedAtAnEarlierSite()
         Settings()
@@ -333,7 +333,7 @@ Public Class RosterTests
         Assert.False(changed)
     End Sub
 
-    ''' <summary>Job 8: the budget's hours view (uctBudget.FillHoursDT) keeps the row of a member missing from the staff list for a user who may see financials but not the admin ones.</summary>
+    ''' <summary>The budget's hours view (uctBudget.FillHoursDT) keeps the row of a member missing from the staff list for a user who may see financials but not the admin ones.</summary>
     <Fact>
     Public Sub BudgetHoursViewKeepsARowOfAMemberMissingFromTheStaffList()
         Settings()

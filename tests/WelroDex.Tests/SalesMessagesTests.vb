@@ -3,15 +3,15 @@ Imports ObsaTo
 Imports WelroDex
 
 ''' <summary>
-''' Staff order (job 9), batch mobile clock-in (19), POS settings (42), message centre e-mail (37),
-''' template list (7) and the location options the create wizard (6) saves, through the program's
+''' Staff order, batch mobile clock-in, POS settings, message centre e-mail,
+''' template list and the location options the create wizard saves, through the program's
 ''' own modules (Friend ones by reflection), against the vendor API stand-in where they use it.
 ''' </summary>
 Public Class SalesMessagesTests
 
     Private Const Site = "harbourcafe"
 
-    ''' <summary>Job 9: the staff order lists saved codes first, then active staff not saved; a moved member gives the new order on Done.</summary>
+    ''' <summary>The staff order lists saved codes first, then active staff not saved; a moved member gives the new order on Done.</summary>
     <Fact>
     Public Sub StaffOrderStartsFromTheSavedOrderAndReturnsTheMovedOne()
         _comodFiles.LocOpts = New clLocOpts
@@ -34,7 +34,7 @@ Public Class SalesMessagesTests
         End Using
     End Sub
 
-    ''' <summary>Job 19: enabling one member for the mobile clock (as the batch form does) is saved to the vendor API for that member only.</summary>
+    ''' <summary>Enabling one member for the mobile clock (as the batch form does) is saved to the vendor API for that member only.</summary>
     <Fact>
     Public Sub BatchMobileClockEnableIsSavedForTheTickedMemberOnly()
         WithApi(Sub(api)
@@ -62,7 +62,7 @@ Public Class SalesMessagesTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 42: the POS settings the sales settings form saves reach the vendor API and come back with the API switch, venue and unit links.</summary>
+    ''' <summary>The POS settings the sales settings form saves reach the vendor API and come back with the API switch, venue and unit links.</summary>
     <Fact>
     Public Sub PosSettingsAreSavedToTheApiAndReadBack()
         WithApi(Sub(api)
@@ -88,7 +88,7 @@ Public Class SalesMessagesTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 6: options read where none were saved yet convert back for saving, and e-mails sent survive the round trip.</summary>
+    ''' <summary>Options read where none were saved yet convert back for saving, and e-mails sent survive the round trip.</summary>
     <Fact>
     Public Sub LocationOptionsConvertBothWaysFromEmptyAndWithSentEmails()
         Const L = "WelroDex.LocationOptionsUtilsv2_0.modAPILocationOptionsv2_0"
@@ -101,7 +101,7 @@ Public Class SalesMessagesTests
         Assert.Equal(New Date(2025, 3, 3), CType(Run(L, "ConvertToNewLocOptsFormat", old, login), Core.LocationOptions).Time.Emails.Sent("7"))
     End Sub
 
-    ''' <summary>Job 7: the template list read from the vendor API names each template saved there.</summary>
+    ''' <summary>The template list read from the vendor API names each template saved there.</summary>
     <Fact>
     Public Sub SavedTemplatesAreListedByName()
         WithApi(Sub(api)
@@ -119,7 +119,7 @@ Public Class SalesMessagesTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 37: the message centre's blind-copied message (to the sender, staff in BCC) and a per-person one are sent through the vendor API.</summary>
+    ''' <summary>The message centre's blind-copied message (to the sender, staff in BCC) and a per-person one are sent through the vendor API.</summary>
     <Fact>
     Public Sub MessageCentreEmailsAreSentThroughTheApi()
         WithApi(Sub(api)

@@ -4,8 +4,8 @@ Imports WelroDex
 
 ''' <summary>
 ''' Settings, payroll mapping, staff import, pay level, onboarding, access, audit and debug jobs
-''' (22-24, 27, 31, 33, 39, 40, 44-46, 49) through the program's own classes and API modules;
-''' backup and restore (47) goes on only through hidden text.
+''' through the program's own classes and API modules;
+''' backup and restore goes on only through hidden text.
 ''' </summary>
 Public Class SettingsTests
 
@@ -23,9 +23,9 @@ Public Class SettingsTests
         Return a
     End Function
 
-    ' ---- one test a job ----
+    ' ---- tests ----
 
-    ''' <summary>Job 33: a user's sites and departments changed through the access module are saved to the API and read back for printing.</summary>
+    ''' <summary>A user's sites and departments changed through the access module are saved to the API and read back for printing.</summary>
     <Fact>
     Public Sub AccessChangedForAUserIsSavedAndReadBack()
         WithApi(Sub(api)
@@ -45,7 +45,7 @@ Public Class SettingsTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 27: the pay level dialog's rates of a new age-based level are kept per age slot, current and future apart.</summary>
+    ''' <summary>The pay level dialog's rates of a new age-based level are kept per age slot, current and future apart.</summary>
     <Fact>
     Public Sub NewAgeBasedPayLevelKeepsARatePerAge()
         Dim level As New clPayLevels.clLevel With {.Name = "Level 1", .IsAgeBased = True}
@@ -62,7 +62,7 @@ Public Class SettingsTests
         Assert.Equal(0F, level.GetHourlyRate(17, "Ord", False, useEmp, mapping))
     End Sub
 
-    ''' <summary>Job 23: an accrual's payroll name is mapped back to the program's accrual within the site's batch only.</summary>
+    ''' <summary>An accrual's payroll name is mapped back to the program's accrual within the site's batch only.</summary>
     <Fact>
     Public Sub AccrualMappingIsLookedUpInTheSitesBatch()
         Dim map As New Core.APIDictionaryList(Of Core.DBAccrualMappingKey, String)
@@ -75,7 +75,7 @@ Public Class SettingsTests
         Assert.Equal("", MappingUtilsv2_0.modAPIMappingsv2_0.GetDBAccrualMapping(map, tabs, "HOLIDAY", "South", Cafe, ""))
     End Sub
 
-    ''' <summary>Job 23: saving the accrual-only mapping form replaces a batch's entry for an edited accrual instead of adding a second one beside it.</summary>
+    ''' <summary>Saving the accrual-only mapping form replaces a batch's entry for an edited accrual instead of adding a second one beside it.</summary>
     <Fact>
     Public Sub AccrualOnlyMappingReplacesTheOldEntry()
         _comodFiles.GarviDex = New clGarviDexSettings
@@ -91,7 +91,7 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    ''' <summary>Job 24: the staff import matches a payroll employee to a member by payroll code, zero-padded for Micropay, an active member before a terminated one.</summary>
+    ''' <summary>The staff import matches a payroll employee to a member by payroll code, zero-padded for Micropay, an active member before a terminated one.</summary>
     <Fact>
     Public Sub StaffImportMatchesPayrollCodesOfActiveStaff()
         Dim staff As New Core.StaffList
@@ -109,7 +109,7 @@ Public Class SettingsTests
         Assert.Equal(-1, StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(staff, "harbourbar", "77", True, False))
     End Sub
 
-    ''' <summary>Job 46: the audit text a change is saved with is split back by the audit viewer into user, site, description and location (the last two are set nowhere).</summary>
+    ''' <summary>The audit text a change is saved with is split back by the audit viewer into user, site, description and location (the last two are set nowhere).</summary>
     <Fact>
     Public Sub AuditDescriptionIsReadBackInItsFourFields()
         _comodFiles.Access = LoggedIn(0, False)
@@ -119,7 +119,7 @@ Public Class SettingsTests
         Assert.Equal({"ann@harbour.test", Cafe, "", ""}, {e.LocalUser, e.UserName, e.UserDesc, e.Location})
     End Sub
 
-    ''' <summary>Job 49: with the API debug window shown, each call to the API is logged in it, request and reply, with its endpoint.</summary>
+    ''' <summary>With the API debug window shown, each call to the API is logged in it, request and reply, with its endpoint.</summary>
     <Fact>
     Public Sub DebugWindowLogsEachApiCall()
         WithApi(Sub(api)
@@ -138,7 +138,7 @@ Public Class SettingsTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 22: the payroll connection's pay category, employee and accrual mappings go to the API's mappings and come back per batch.</summary>
+    ''' <summary>The payroll connection's pay category, employee and accrual mappings go to the API's mappings and come back per batch.</summary>
     <Fact>
     Public Sub PayrollMappingsGoToTheApiFormAndBack()
         Dim g As New clGlobalSettings
@@ -160,7 +160,7 @@ Public Class SettingsTests
         Assert.Equal("P", ParallelUtilsv2_0.modAPIParallelsv2_0.ConvertGlobalSettingsToParallelSettings(g).StoreMapping.Single.Prefix)
     End Sub
 
-    ''' <summary>Job 40: departments with their linked roles are saved to the API's user settings and read back in the order they were listed.</summary>
+    ''' <summary>Departments with their linked roles are saved to the API's user settings and read back in the order they were listed.</summary>
     <Fact>
     Public Sub DepartmentsAndTheirRolesAreSavedInTheirOrder()
         WithApi(Sub(api)
@@ -182,7 +182,7 @@ Public Class SettingsTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 40: saving the departments form with the parallel payroll's job column shown and the main job column not keeps each department's parallel job.</summary>
+    ''' <summary>Saving the departments form with the parallel payroll's job column shown and the main job column not keeps each department's parallel job.</summary>
     <Fact>
     Public Sub DepartmentsParallelJobIsSavedWithoutTheMainJobColumn()
         WithApi(Sub(api)
@@ -211,7 +211,7 @@ Public Class SettingsTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 44: the mobile clock's proximity check (site point, metres, by role) and a role's point are saved to the API and read back.</summary>
+    ''' <summary>The mobile clock's proximity check (site point, metres, by role) and a role's point are saved to the API and read back.</summary>
     <Fact>
     Public Sub MobileProximitySettingsAreSavedAndReadBack()
         WithApi(Sub(api)
@@ -237,7 +237,7 @@ Public Class SettingsTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 39: a department without a colour gets a pair no other uses, keeps it, and a colour set in the colour settings is the one read.</summary>
+    ''' <summary>A department without a colour gets a pair no other uses, keeps it, and a colour set in the colour settings is the one read.</summary>
     <Fact>
     Public Sub DepartmentColoursAreAssignedOnceAndKept()
         Dim c As New Core.Colours
@@ -252,7 +252,7 @@ Public Class SettingsTests
         Assert.Equal(Drawing.Color.Yellow.ToArgb, f3.ToArgb)
     End Sub
 
-    ''' <summary>Job 31: the onboarding form's sections are ordered by position, renumbered when one is removed, found by text in any case.</summary>
+    ''' <summary>The onboarding form's sections are ordered by position, renumbered when one is removed, found by text in any case.</summary>
     <Fact>
     Public Sub OnboardingSectionsAreRenumberedWhenOneIsRemoved()
         Dim sections As New Staff_OnBoarding.UserPromptSections
@@ -266,7 +266,7 @@ Public Class SettingsTests
         Assert.False(sections.ContainsSectionText("Bank account"))
     End Sub
 
-    ''' <summary>Job 45: survey questions are numbered as added, sub-questions under their parent, and renumbered when one is removed.</summary>
+    ''' <summary>Survey questions are numbered as added, sub-questions under their parent, and renumbered when one is removed.</summary>
     <Fact>
     Public Sub SurveyQuestionsAreRenumberedWhenOneIsRemoved()
         Dim survey As New Surveys.Survey
@@ -343,7 +343,7 @@ Public Class SettingsTests
         Assert.Equal({"South|Ord|2"}, myob.TimesheetColumnOrder.Select(Function(x) x.Batch & "|" & x.ColumnName & "|" & x.OrderNumber))
     End Sub
 
-    ''' <summary>Job 24: an Ascender staff import row takes the code of the member it matches in the site's own staff list, not of the member at the same place in the shared list.</summary>
+    ''' <summary>An Ascender staff import row takes the code of the member it matches in the site's own staff list, not of the member at the same place in the shared list.</summary>
     <Fact>
     Public Sub AscenderImportRowTakesTheCodeOfTheMemberMatchedInTheSitesList()
         Dim person = Function(code As String, payrollCode As String)
@@ -377,7 +377,7 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    ''' <summary>Job 24: the staff import (MYOB Advanced) stores a mobile in international form with its inner zeros, 0410 203 040 as 61410203040.</summary>
+    ''' <summary>The staff import (MYOB Advanced) stores a mobile in international form with its inner zeros, 0410 203 040 as 61410203040.</summary>
     <Fact>
     Public Sub StaffImportKeepsTheInnerZerosOfAMobile()
         Dim contact As New MYOB_Advanced._comodMYOB_Advanced_API.MainContact With {.Phone1 = New MYOB_Advanced._comodMYOB_Advanced_API.StringValue With {.value = "0410 203 040"}}

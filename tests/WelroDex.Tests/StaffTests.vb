@@ -3,7 +3,7 @@ Imports WelroDex
 Imports WelroDex.StaffUtilsv2_0
 
 ''' <summary>
-''' Staff list and edit (29) and staff locations (32) through the modules and forms that load and save
+''' Staff list and edit and staff locations through the modules and forms that load and save
 ''' them, against the vendor API stand-in.
 ''' </summary>
 Public Class StaffTests
@@ -39,9 +39,9 @@ Public Class StaffTests
         Return modAPIStaffv2_0.Write(Nothing, Cafe, False, New Core.StaffListItem, m, True, New Core.StaffDetailListItem, New Core.StaffDetailListItem, "", notes, True)
     End Function
 
-    ' ---- one test a job ----
+    ' ---- tests ----
 
-    ''' <summary>Job 29: a member added in the staff editor is listed by the staff list's read, opens in the editor with the notes, and an edit there is saved.</summary>
+    ''' <summary>A member added in the staff editor is listed by the staff list's read, opens in the editor with the notes, and an edit there is saved.</summary>
     <Fact>
     Public Sub MemberAddedInTheEditorIsListedAndEditedAgain()
         WithApi(Sub(api)
@@ -66,7 +66,7 @@ Public Class StaffTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 32: clock locations ticked for a member in the staff locations dialog, and the dialog's location abbreviations, are saved and read back through the reads and writes the dialog makes (with the dialog's form they stop on hidden text).</summary>
+    ''' <summary>Clock locations ticked for a member in the staff locations dialog, and the dialog's location abbreviations, are saved and read back through the reads and writes the dialog makes (with the dialog's form they stop on hidden text).</summary>
     <Fact>
     Public Sub StaffLocationsAndAbbreviationsAreSavedAndReadBack()
         WithApi(Sub(api)
@@ -123,7 +123,7 @@ Public Class StaffTests
                 End Sub)
     End Sub
 
-    ''' <summary>Job 29: the balance the staff editor's accrual dialog (frmAccrual) shows: leave taken after a set-to lowers it.</summary>
+    ''' <summary>The balance the staff editor's accrual dialog (frmAccrual) shows: leave taken after a set-to lowers it.</summary>
     <Fact>
     Public Sub LeaveTakenAfterASetToLowersTheAccrualBalance()
         Dim accrual As New clGroups.clAccrual With {.Name = "Annual Leave", .Basis = modEnums.enmAccrualBasis.accrue_fixed_hours_per_non_overtime_hour_worked}
