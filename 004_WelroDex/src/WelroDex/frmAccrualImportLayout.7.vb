@@ -80,13 +80,13 @@ Partial Class frmAccrualImportLayout
             ' A cell holds one label at a time. The label already stored there loses its image and
             ' gets the late-bound setter with True before it is replaced.
             If fGreFileView.GetUserData(row, col) IsNot Nothing Then
-                SetCellImage2(fGreFileView, row, col, Nothing)
+                SetCellImage(fGreFileView, row, col, Nothing)
                 LateSetComplexMember(fGreFileView.GetUserData(row, col), Nothing, GetResourceByIndex(29776), New Object() {True}, Nothing, Nothing, False, True)
             End If
 
             ' CType throws if Tag holds anything other than a Bitmap.
             image = CType(StatusLabel.Tag, Bitmap)
-            SetCellImage2(GetFGreFileView(Me), row, col, image)
+            SetCellImage(GetFGreFileView(Me), row, col, image)
 
             If IsRadioChecked(GetAccrualAcrossRadio(Me)) Then
                 CType(GetFGreFileView(Me), C1.Win.C1FlexGrid.C1FlexGridBase)(row, col) = ""
@@ -115,7 +115,7 @@ Partial Class frmAccrualImportLayout
             ' The label stored here is what the occupancy check above finds on the next drop into
             ' this cell.
             SetCellUserData(fGreFileView, row, col, StatusLabel)
-            SetCellStyle5(fGreFileView, row, col, GetCellStyleByName(grid.Styles, GetResourceByIndex(313568)))
+            SetCellStyle(fGreFileView, row, col, GetCellStyleByName(grid.Styles, GetResourceByIndex(313568)))
 
             AutoSizeColumn(GetFGreFileView(Me), col)
             ' The auto-sized width grows by 30% and is rounded. For example, 80 becomes 104.

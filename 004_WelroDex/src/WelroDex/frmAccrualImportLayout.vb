@@ -239,7 +239,7 @@ Partial Public Class frmAccrualImportLayout
         Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGrid).HitTest(point)
     End Function
 
-    Friend Shared Sub SetCellImage2(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal image As Object)
+    Friend Shared Sub SetCellImage(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal image As Object)
         DirectCast(grid, C1FlexGridBase).SetCellImage(row, col, DirectCast(image, Image))
     End Sub
 
@@ -263,7 +263,7 @@ Partial Public Class frmAccrualImportLayout
         DirectCast(grid, C1FlexGridBase).SetUserData(row, col, value)
     End Sub
 
-    Friend Shared Sub SetCellStyle5(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal style As Object)
+    Friend Shared Sub SetCellStyle(ByVal grid As Object, ByVal row As Integer, ByVal col As Integer, ByVal style As Object)
         DirectCast(grid, C1FlexGridBase).SetCellStyle(row, col, DirectCast(style, CellStyle))
     End Sub
 

@@ -30,7 +30,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         'Highlight the pending ones again
         For Index As Integer = 0 To SelectedRows.Count - 1
-            grdRequests.Rows(SelectedRows(Index)).StyleNew.BackColor = GetHighlightColor2()
+            grdRequests.Rows(SelectedRows(Index)).StyleNew.BackColor = GetPendingHighlightColor()
         Next
 
         sRes = ""

@@ -290,7 +290,7 @@ Partial Public Class frmCombinedLeaveUnavailability
     End Function
 
     ' The back colour the pending requests get again after a refresh.
-    Friend Shared Function GetHighlightColor2() As Color
+    Friend Shared Function GetPendingHighlightColor() As Color
         Return Color.Yellow
     End Function
 

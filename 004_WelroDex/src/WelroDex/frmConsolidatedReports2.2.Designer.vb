@@ -83,7 +83,7 @@ Partial Class frmConsolidatedReports2
         Label1 = New System.Windows.Forms.Label()
         cmFav = New System.Windows.Forms.ContextMenuStrip(_components)
         RemoveFavouriteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        SetToolTip2(Me, New System.Windows.Forms.ToolTip(_components))
+        SetToolTip(Me, New System.Windows.Forms.ToolTip(_components))
         AbsenteeReportC019ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         mnuStrip.SuspendLayout()
         pnlMenuContainer.SuspendLayout()

@@ -675,7 +675,7 @@ Partial Public Class frmConsolidatedReports2
         DirectCast(target, frmConsolidatedReports2).SalesAndWagesGraphsToolStripMenuItem = DirectCast(value, ToolStripMenuItem)
     End Sub
 
-    Friend Shared Sub SetToolTip2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetToolTip(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmConsolidatedReports2).mnuTT = DirectCast(value, ToolTip)
     End Sub
 

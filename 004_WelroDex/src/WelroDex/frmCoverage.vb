@@ -7,9 +7,9 @@ Public Class frmCoverage
     ' Copy of the roster shown by this form
     Private mRoster As clRoster
     Private mOnLoadComplete As Boolean
-    ' The hours format is a hidden text of the first commit (an obfuscated name) and is not
-    ' rebuilt: it stays empty, which Format reads as the general format (450 minutes give 7.5).
-    Private ReadOnly siSm5 As String = String.Empty
+    ' The hours format stays empty, which Format reads as the general format (450 minutes
+    ' give 7.5).
+    Private ReadOnly HoursFormat As String = String.Empty
 
     Public Sub New(ByVal periodStartDate As DateTime, ByVal fortnightly As Boolean, ByVal newRoster As clRoster)
 
@@ -88,7 +88,7 @@ Public Class frmCoverage
                         list_hTime.Add("")
                     Else
                         ' This converts minutes to hours, so 450 minutes gives 7.5.
-                        list_hTime.Add(CStr(Format((hTime / 60), siSm5)))
+                        list_hTime.Add(Format((hTime / 60), HoursFormat))
                     End If
                 End If
             Next dayIndex

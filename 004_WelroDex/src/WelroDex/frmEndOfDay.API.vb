@@ -506,7 +506,7 @@ HookEvents:
         DirectCast(target, Timer).Enabled = value
     End Sub
 
-    Friend Shared Function GetRosterStartDate2(ByVal target As Object) As Date
+    Friend Shared Function GetRosterStartDate(ByVal target As Object) As Date
         Return DirectCast(target, RosterListItem).StartDate
     End Function
 
@@ -564,7 +564,7 @@ HookEvents:
     End Function
 
     ' RunPendingUpdate, RefreshRosterView and LoadEndOfDay stand, like
-    ' StartupHelpers.StartupTasks.RunStartupTask, for a statement the first commit left out, and
+    ' StartupHelpers.StartupTasks.RunStartupTask, for a statement left out, and
     ' do nothing. In the same slots (a failed ConfirmDay check, the clocked-in and submitted
     ' checks, after the site switch) this form and frmEndOfDay_API_Faster call RunStartupTask,
     ' RunPendingUpdate or RunStaticAction, one form the one where the other has the other;

@@ -230,7 +230,7 @@ Partial Public Class frmEndOfDay_API
 
         Dim rosterFound As Boolean = False
         For rosterIndex As Integer = 0 To GetRosterItemCount(lists.Rosters) - 1
-            If CompareDates(GetRosterStartDate2(lists.Rosters(rosterIndex)), rosterDate) = 0 Then
+            If CompareDates(GetRosterStartDate(lists.Rosters(rosterIndex)), rosterDate) = 0 Then
                 rosterFound = True
                 Exit For
             End If

@@ -208,7 +208,7 @@ Partial Public Class frmEndOfDay_API_Faster
         blnRosterFound = False
         ' A roster counts as found only when its start date equals datRosterDate exactly.
         For intRoster As Integer = 0 To ListsAPI.Rosters.Count - 1
-            If GetRosterStartDate2(ListsAPI.Rosters(intRoster)) = datRosterDate Then
+            If GetRosterStartDate(ListsAPI.Rosters(intRoster)) = datRosterDate Then
                 blnRosterFound = True
                 Exit For
             End If

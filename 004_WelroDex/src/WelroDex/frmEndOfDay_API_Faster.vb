@@ -178,7 +178,7 @@ Partial Public Class frmEndOfDay_API_Faster
         Return Global.WelroDex.frmSMSSend.IsStaffTerminated(entry)
     End Function
 
-    Friend Shared Function GetRosterStartDate2(ByVal target As Object) As Date
+    Friend Shared Function GetRosterStartDate(ByVal target As Object) As Date
         Return DirectCast(target, Core.RosterListItem).StartDate
     End Function
 
@@ -220,7 +220,7 @@ Partial Public Class frmEndOfDay_API_Faster
     End Function
 
     ' RunStaticAction and CompleteDayChange stand, like StartupHelpers.StartupTasks.RunStartupTask,
-    ' for a statement the first commit left out, and do nothing. In the same slots (a failed
+    ' for a statement left out, and do nothing. In the same slots (a failed
     ' ConfirmDay check, the clocked-in check, after the site switch) this form and
     ' frmEndOfDay_API call RunStartupTask, RunStaticAction or RunPendingUpdate, one form the one
     ' where the other has the other; this form's own second copy of the clocked-in check

@@ -76,23 +76,23 @@ Partial Class frmImportAccruals
         SetRowCount(GetGridRows(grid), 3)
         ' Seven columns, indices 0 to 6. Each one is named below, and the caption loop relies on
         ' every index having a name.
-        SetColumnCount(GetGridColumns2(grid), 7)
+        SetColumnCount(GetGridColumns(grid), 7)
         ' Rows 1 and 2 carry their labels in column 0. Row 0 is left for the captions.
         SetGridCell(grid, 1, 0, GetResourceString(319562))
         SetGridCell(grid, 2, 0, StringTable.StringTable.GetMessageText(319548))
-        SetColumnName(GetColumnAt(GetGridColumns2(grid), 0), GetResourceString(334162))
+        SetColumnName(GetColumnAt(GetGridColumns(grid), 0), GetResourceString(334162))
         DirectCast(GetColumnAt(grid.Cols, 1), C1.Win.C1FlexGrid.Column).Name = CStr(GetResourceString(334174))
-        SetColumnName(GetColumnAt(GetGridColumns2(grid), 2), StringTable.StringTable.GetMessageText(334190))
-        SetColumnName(GetColumnAt(GetGridColumns2(grid), 3), GetResourceString(334236))
-        DirectCast(GetGridColumns2(grid), C1.Win.C1FlexGrid.ColumnCollection)(4).Name = CStr(GetResourceString(334274))
-        SetColumnName(GetColumnAt(GetGridColumns2(grid), 5), GetResourceString(334322))
-        DirectCast(GetGridColumns2(grid), C1.Win.C1FlexGrid.ColumnCollection)(6).Name = CStr(GetResourceString(334354))
+        SetColumnName(GetColumnAt(GetGridColumns(grid), 2), StringTable.StringTable.GetMessageText(334190))
+        SetColumnName(GetColumnAt(GetGridColumns(grid), 3), GetResourceString(334236))
+        DirectCast(GetGridColumns(grid), C1.Win.C1FlexGrid.ColumnCollection)(4).Name = CStr(GetResourceString(334274))
+        SetColumnName(GetColumnAt(GetGridColumns(grid), 5), GetResourceString(334322))
+        DirectCast(GetGridColumns(grid), C1.Win.C1FlexGrid.ColumnCollection)(6).Name = CStr(GetResourceString(334354))
 
         ' Copies each column name into its caption, so the visible headers are the resource texts
         ' set above.
         lastColumn = GetColumnCount(grid.Cols) - 1
         For columnIndex As Integer = 0 To lastColumn
-            SetColumnCaption(GetColumnAt(grid.Cols, columnIndex), GetColumnName(GetColumnAt(GetGridColumns2(grid), columnIndex)))
+            SetColumnCaption(GetColumnAt(grid.Cols, columnIndex), GetColumnName(GetColumnAt(GetGridColumns(grid), columnIndex)))
         Next
 
         ' Sized after the captions are set so the widths fit the header text.
@@ -449,7 +449,7 @@ Partial Class frmImportAccruals
         Return DirectCast(target, frmImportAccruals).txtFileToImport
     End Function
 
-    Friend Shared Function GetGridColumns2(ByVal grid As Object) As Object
+    Friend Shared Function GetGridColumns(ByVal grid As Object) As Object
         Return Global.Availability.Dialogs.AvailabilityForm.GetGridColumns(grid)
     End Function
 
@@ -567,7 +567,7 @@ Partial Class frmImportAccruals
     End Function
 
     ''' <summary>
-    ''' Stands, like RunStartupTask, for a statement the first commit left out, and does nothing:
+    ''' Stands, like RunStartupTask, for a statement left out, and does nothing:
     ''' the form's other routines end in RunStartupTask in the same place, after their last step.
     ''' </summary>
     Private Sub RefreshImportState()

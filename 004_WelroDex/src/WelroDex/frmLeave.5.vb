@@ -158,7 +158,7 @@ Partial Public Class frmLeave
             Loop
         Next
 
-        frm = New ProgressDlg(StringTable.StringTable.GetMessageText(687742), AddressOf DelegateCache.Instance.RunBatchOne, True)
+        frm = New ProgressDlg(StringTable.StringTable.GetMessageText(687742), AddressOf DelegateCache.Instance.ProcessBatchCommands, True)
         Helpers2.SkinModule.SkinFormAndFitScreen(frm, True)
         frm.ShowDialog()
 
@@ -222,7 +222,7 @@ Partial Public Class frmLeave
     ''' <summary>
     ''' Reads a date from a portal data row; an empty cell gives Date.MinValue.
     ''' </summary>
-    Private NotInheritable Class M
+    Private NotInheritable Class PortalDates
         Public Shared Function GetDateValue(ByVal value As Object) As Date
             If value Is Nothing OrElse IsDBNull(value) Then Return Date.MinValue
             Return CDate(value)
@@ -236,16 +236,16 @@ Partial Public Class frmLeave
     Private NotInheritable Class DelegateCache
         Public Shared ReadOnly Instance As New DelegateCache
 
-        Public Sub RunBatchOne()
+        Public Sub ProcessBatchCommands()
             modSportal.ProcessBatchCommands()
         End Sub
 
         Public Sub RunBatchCheckOne()
-            RunBatchOne()
+            ProcessBatchCommands()
         End Sub
 
         Public Sub RunBatchTwo()
-            RunBatchOne()
+            ProcessBatchCommands()
         End Sub
     End Class
 End Class

@@ -109,9 +109,9 @@ Partial Public Class frmLeave
                 Dim obj As Object
                 For Each obj In dtRequests.Rows
                     Dim dtFrom As Date
-                    dtFrom = M.GetDateValue(obj("From"))
+                    dtFrom = PortalDates.GetDateValue(obj("From"))
                     Dim dtTo As Date
-                    dtTo = M.GetDateValue(obj("To"))
+                    dtTo = PortalDates.GetDateValue(obj("To"))
                     Dim sKey As String = obj(StringTable.StringTable.GetMessageText(67428))
                     Dim sStaffCode As String = obj("StaffCode")
                     Dim StaffCollisions As SortedList(Of String, List(Of Date)) = GetLeaveCollisions(dtFrom, dtTo, sStaffCode)

@@ -122,9 +122,9 @@ Partial Public Class frmLeaveSpecific
             AddHandler _rosterStrips(iStrip).SelectionChanged, AddressOf PopulateStrips
             AddHandler _rosterStrips(iStrip).MouseUp, AddressOf RosterStrip_MouseUp
             AddHandler _rosterStrips(iStrip).ActionClicked, AddressOf RosterStrip_ActionClicked
-            AttachClickHandler2(ReadClearMenuItem(_rosterStrips(iStrip)), New EventHandler(AddressOf RosterStrip_copypastecut))
-            AttachClickHandler2(ReadCutMenuItem(_rosterStrips(iStrip)), New EventHandler(AddressOf RosterStrip_copypastecut))
-            AttachClickHandler2(ReadPasteMenuItem(_rosterStrips(iStrip)), New EventHandler(AddressOf RosterStrip_copypastecut))
+            AttachClickHandler(ReadClearMenuItem(_rosterStrips(iStrip)), New EventHandler(AddressOf RosterStrip_copypastecut))
+            AttachClickHandler(ReadCutMenuItem(_rosterStrips(iStrip)), New EventHandler(AddressOf RosterStrip_copypastecut))
+            AttachClickHandler(ReadPasteMenuItem(_rosterStrips(iStrip)), New EventHandler(AddressOf RosterStrip_copypastecut))
 
             'load the date label for the row
             DateLabels(iStrip) = New Label

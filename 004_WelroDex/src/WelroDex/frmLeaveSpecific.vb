@@ -161,7 +161,7 @@ Partial Public Class frmLeaveSpecific
         Return _comodFiles.LocHols IsNot Nothing AndAlso _comodFiles.LocHols.PubHolEntry(onDate) IsNot Nothing
     End Function
 
-    Friend Shared Sub AttachClickHandler2(ByVal item As Object, ByVal handler As EventHandler)
+    Friend Shared Sub AttachClickHandler(ByVal item As Object, ByVal handler As EventHandler)
         AddHandler DirectCast(item, ToolStripItem).Click, handler
     End Sub
 

@@ -59,7 +59,7 @@ Partial Public Class frmLorvoNoConfig
         ' This index comes from grdBridaToStaff but is used on both grids, so Terminated must sit
         ' at the same column position in grdSSStaff.
         Dim termColIndx As Integer = grdBridaToStaff.Cols.IndexOf(StaffDTNames.Terminated)
-        DmnRea1rlHEFyseW2k6v(grdBridaToStaff.DataSource)
+        IgnoreGridDataSource(grdBridaToStaff.DataSource)
 
         Dim r As Row, rows As Integer
         Dim nameMatches As Boolean

@@ -537,12 +537,10 @@ Partial Public Class frmLorvoNoConfig
     End Function
 
     ''' <summary>
-    ''' An obfuscated name the first commit kept, called with the staff grid's data source and its
-    ''' result unused: which method it stands for only the obfuscator's token layer could tell,
-    ''' which is not rebuilt. The filtering after the call works on the grid rows alone, so it does
-    ''' nothing here.
+    ''' Called with the staff grid's data source and does nothing with it: the filtering after the
+    ''' call works on the grid rows alone.
     ''' </summary>
-    Friend Shared Sub DmnRea1rlHEFyseW2k6v(ByVal dataSource As Object)
+    Friend Shared Sub IgnoreGridDataSource(ByVal dataSource As Object)
     End Sub
 End Class
 End Namespace

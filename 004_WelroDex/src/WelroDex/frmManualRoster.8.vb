@@ -6,7 +6,7 @@ Namespace WelroDex
 Partial Public Class frmManualRoster
     Inherits Form
 
-    Sub AddSplit4(ByVal WhichGrid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal WhichDate As Date, ByVal StaffCode As String, ByVal ThisSplit As Split, ByVal SiteCode As String)
+    Sub AddSplit(ByVal WhichGrid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal WhichDate As Date, ByVal StaffCode As String, ByVal ThisSplit As Split, ByVal SiteCode As String)
 
         Dim Rw As Integer
         Dim FromRow As Integer

@@ -97,7 +97,7 @@ Partial Public Class frmManualRoster
                                 If staffCode = "" Then
                                     staffCode = LookupString(702658) & iD.ToString & LookupString(25248) & iShift.ToString & StringTable.StringTable.GetMessageText(16844)
                                 End If
-                                AddSplit4(NewGrid, ThisDate, staffCode, thisSplit, AltSiteCode)
+                                AddSplit(NewGrid, ThisDate, staffCode, thisSplit, AltSiteCode)
                             Next
                         End With
                     Next

@@ -12,7 +12,7 @@ Public Class frmMenuFormTemplate
     Private MenuList_ As App.MenuLists.MenuItemList
 
     ''' <summary>
-    ''' Keyed by the same message text that is each item's first constructor argument. BuildMenu1
+    ''' Keyed by the same message text that is each item's first constructor argument. BuildMenu
     ''' looks items up by that key, so BuildMenuList must fill this first.
     ''' </summary>
     Private _MenuList As clUnSortedList(Of String, MenuItem2)
@@ -57,7 +57,7 @@ Public Class frmMenuFormTemplate
     ''' headings, and 598064 under the first two. Each placement gets its own ToolStripMenuItem in
     ''' AddMenuItems.
     ''' </summary>
-    Public Sub BuildMenu1()
+    Public Sub BuildMenu()
         Dim _x As Integer = 0
 
         Dim menuA As New MenuItem2("", StringTable.StringTable.GetMessageText(226374), MenuItem2.MenuKind.Headings, "")
@@ -210,7 +210,7 @@ Public Class frmMenuFormTemplate
     Public Sub LoadMenu()
 
         BuildMenuList()
-        BuildMenu1()
+        BuildMenu()
 
         Dim MainMenu As New MenuStrip()
 
