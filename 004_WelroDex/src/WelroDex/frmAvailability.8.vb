@@ -245,7 +245,7 @@ Partial Public Class frmAvailability
 
 #End Region
 
-#Region " Bug #5759: Move grid information to the api 2.0 refresh "
+#Region " Move grid information to the api 2.0 refresh "
 
     ''' <summary>
     ''' Ticking or unticking a request copies that state to every row below it whose 751258 column

@@ -135,7 +135,7 @@ Partial Public Class frmEndOfDay_API_Faster
 #End Region
 
     ''' <summary>
-    ''' The action text of the strips. Its text is not in the first commit; the strips here show no
+    ''' The action text of the strips. It is empty; the strips here show no
     ''' action button.
     ''' </summary>
     Private NotInheritable Class Messages

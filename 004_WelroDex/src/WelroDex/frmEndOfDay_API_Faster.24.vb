@@ -156,7 +156,7 @@ Partial Public Class frmEndOfDay_API_Faster
     End Sub
 
     Private Function GetUseAltNotes() As Boolean
-        '// #0002972: Option whether to show separate Notes by Department in Timesheet
+        '// Option whether to show separate Notes by Department in Timesheet
         Dim lbUseAltNoteMode As Boolean
         lbUseAltNoteMode = _comodFiles.SiteSettings.TSNotesByDept
         GetUseAltNotes = lbUseAltNoteMode

@@ -545,7 +545,7 @@ Partial Class frmMultiSiteTimeSheets
     End Function
 
     ''' <summary>
-    ''' Stands, like StartupHelpers.StartupTasks.RunStartupTask, for a statement the first commit
+    ''' Stands, like StartupHelpers.StartupTasks.RunStartupTask, for a statement
     ''' left out, and does nothing: GetRosterDatesrange, the twin of GetTimeSheets with the same
     ''' parameters, ends in RunStartupTask where GetTimeSheets ends in this call.
     ''' </summary>
