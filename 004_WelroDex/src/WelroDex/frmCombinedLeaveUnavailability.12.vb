@@ -44,7 +44,7 @@ Namespace WelroDex
                         ' table.
                         _leaveTable = dt.Copy()
                         If iLeaveCountLimit < 0 Then
-                            iLeaveCountLimit = modSportal.Get_LeaveCountLimit(CStr(GetSportalSiteCode()))
+                            iLeaveCountLimit = modSportal.Get_LeaveCountLimit(GetSportalSiteCode())
                             btnShowCollisions.Visible = (iLeaveCountLimit > 0)
                             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                                 Dim qCollisions As New SortedList(Of String, SortedList(Of String, List(Of Date)))

@@ -172,7 +172,7 @@ Partial Public Class frmCombinedLeaveUnavailability
         Loop
 
         If modSportal.SportalUsingAvailability() = True Then
-            Call modSportal.Send_AvailabilityToSportal(CStr(GetSportalSiteCode()), a, StringTable.StringTable.GetMessageText(23586), DisableChangesToDataOnServer, App.RosterHelpers.CurrentStaff, False)
+            Call modSportal.Send_AvailabilityToSportal(GetSportalSiteCode(), a, StringTable.StringTable.GetMessageText(23586), DisableChangesToDataOnServer, App.RosterHelpers.CurrentStaff, False)
         End If
 
         ' Saved after every entry is removed and the portal send has run, but before grid rows go,

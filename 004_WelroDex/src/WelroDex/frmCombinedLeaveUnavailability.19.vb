@@ -15,7 +15,7 @@ Partial Public Class frmCombinedLeaveUnavailability
 
         'Nothing is sent while changes to the server are disabled
         If modSession.DisableChangesToDataOnServer Then Exit Sub
-        If Not modSportal.SiteUsingPortal(CStr(GetSportalSiteCode())) Then Exit Sub
+        If Not modSportal.SiteUsingPortal(GetSportalSiteCode()) Then Exit Sub
 
         Dim dtRequests As DataTable = Nothing
         Dim dtLeave As DataTable = _leaveTable

@@ -182,7 +182,7 @@ Partial Public Class frmEndOfDay_API
         ' The Tag is "<sDate> <selected date as yyyy-MM-dd>", so sDate must not contain a space.
         Dim sDate As String = CStr(Sender.Tag.Split(" ")(0))
         Dim sID As String = CStr(Sender.Tag.Split(" ")(1))
-        MarkDayasRead(CStr(GetSportalSiteCode()), sDate, sID)
+        MarkDayasRead(GetSportalSiteCode(), sDate, sID)
         ' Closes the dialog that owns the button, only after the note has been marked.
         Sender.FindForm.Close()
     End Sub

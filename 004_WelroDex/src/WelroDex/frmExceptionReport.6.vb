@@ -143,7 +143,7 @@ Partial Public Class frmExceptionReport
             If cmbStaffList.Text <> "" Then
                 If rowValue IsNot Nothing Then
                     If Not Stafffilter Then
-                        Stafffilter = Not rowValue.ToString().ToUpper().Contains(CType(cmbStaffList.Text, String).ToUpper())
+                        Stafffilter = Not rowValue.ToString().ToUpper().Contains(cmbStaffList.Text.ToUpper())
                     End If
                 End If
             End If

@@ -111,9 +111,9 @@ Partial Public Class frmImportMeridianStaff_API
                     If lclsCol.IsOpt Then
                         ' A column shared by several award groups is added only once, keyed by
                         ' its name or alias.
-                        If Not BooleanColumnNames.Contains(CStr(lclsCol.NameOrAlias())) Then
-                            BooleanColumnNames.Add(CStr(lclsCol.NameOrAlias()))
-                            lvwStaff.Columns.Add(CStr(lclsCol.NameOrAlias()))
+                        If Not BooleanColumnNames.Contains(lclsCol.NameOrAlias()) Then
+                            BooleanColumnNames.Add(lclsCol.NameOrAlias())
+                            lvwStaff.Columns.Add(lclsCol.NameOrAlias())
                         End If
                     End If
                     lclsCol = Nothing

@@ -28,8 +28,7 @@ Public Class frmMYOBAuth
     End Sub
 
     Private Function GetStringBetween(ByVal sData As String, ByVal sBegin As String, ByVal sEnd As String) As String
-        Dim sResult As String = Regex.Match(sData, sBegin & "(.+)" & sEnd).Groups(1).Value
-        Return sResult
+        Return Regex.Match(sData, sBegin & "(.+)" & sEnd).Groups(1).Value
     End Function
 
     Private Sub webMain_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles webMain.DocumentCompleted
