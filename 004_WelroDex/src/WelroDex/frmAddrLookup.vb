@@ -78,7 +78,7 @@ Public Class frmAddrLookup
     End Sub
     Private Sub txtAddress_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtState.KeyPress, txtPostcode.KeyPress, txtAddress.KeyPress, txtCountry.KeyPress
         Select Case e.KeyChar
-            Case Chr(13)
+            Case ControlChars.Cr
                 ProcessSearchClicked()
         End Select
     End Sub

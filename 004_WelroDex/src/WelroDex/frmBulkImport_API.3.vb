@@ -16,7 +16,7 @@ Partial Public Class frmBulkImport_API
             ' Splitting on both CR and LF with empty entries removed accepts CRLF, LF-only or
             ' CR-only endings and drops blank lines. Array positions therefore do not match
             ' physical line numbers.
-            Dim mFileLines() As String = My.Computer.FileSystem.ReadAllText(FilePathToLoad).Split(New Char() {Chr(13), vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim mFileLines() As String = My.Computer.FileSystem.ReadAllText(FilePathToLoad).Split(New Char() {ControlChars.Cr, vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
 
 
             ' These positions are fallbacks, used only when the header row has no matching name

@@ -98,7 +98,7 @@ Partial Public Class frmImportMeridianStaff_API
                     For intCount2 = 0 To lstStoreMapping.Count - 1
                         If _softwareSettings.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
                             ' In TABS format the flag field holds location, tab, prefix.
-                            tempArray = strStaff(FlagIndex).Split(Chr(9))
+                            tempArray = strStaff(FlagIndex).Split(ControlChars.Tab)
                             ' A mapping with a blank prefix matches any prefix. OrElse skips
                             ' tempArray(1) in that case.
                             If tempArray(0) = lstStoreMapping(intCount2).MeridianLocation AndAlso (lstStoreMapping(intCount2).Prefix.Trim = String.Empty OrElse tempArray(1) = lstStoreMapping(intCount2).Prefix) Then

@@ -33,8 +33,8 @@ Partial Public Class frmImportMeridianStaff_API
         Next
         For i As Integer = 0 To lstSites.Count - 1
             ' A site that holds tabs keeps only its first two tab fields on its "/" line.
-            If lstSites(i).Split(Chr(9)).Length > 1 Then
-                strO &= vbNewLine & "/" & lstSites(i).Split(Chr(9))(0) & Chr(9) & lstSites(i).Split(Chr(9))(1)
+            If lstSites(i).Split(ControlChars.Tab).Length > 1 Then
+                strO &= vbNewLine & "/" & lstSites(i).Split(ControlChars.Tab)(0) & ControlChars.Tab & lstSites(i).Split(ControlChars.Tab)(1)
             Else
                 strO &= vbNewLine & "/" & lstSites(i)
             End If
