@@ -39,7 +39,7 @@ Partial Public Class DepRoleLinkOnly
         ' If no node matches, neither the table nor the department list is changed.
         If tn Is Nothing Then Exit Sub
 
-        tnSelected = CType(tn, TreeNode)
+        tnSelected = tn
         ' Child nodes are keyed by their text, so a link already shown is not added twice and a
         ' missing one is not removed.
         If tnSelected.Nodes.ContainsKey(NodeText) Then
@@ -162,9 +162,9 @@ Partial Public Class DepRoleLinkOnly
         Else
             If DepartmentTree2.SelectedNode.Level = 1 Then
                 'Node is a first level node.
-                tn = CType(DepartmentTree2.SelectedNode, TreeNode)
+                tn = DepartmentTree2.SelectedNode
             ElseIf DepartmentTree2.SelectedNode.Level = 2 Then
-                tn = CType(DepartmentTree2.SelectedNode, TreeNode).Parent
+                tn = DepartmentTree2.SelectedNode.Parent
             End If
         End If
 
@@ -184,7 +184,7 @@ Partial Public Class DepRoleLinkOnly
 
         Link2 = ""
         ReturnedText = ""
-        tnSelected = CType(DepartmentTree2.SelectedNode, TreeNode)
+        tnSelected = DepartmentTree2.SelectedNode
 
         ' Only level 2 nodes represent a link. Their own Tag and their parent's Tag give the two
         ' names.

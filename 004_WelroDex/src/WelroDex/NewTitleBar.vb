@@ -355,9 +355,9 @@ Public Class NewTitleBar
         dragger.AttachMouseHandlers(parentCtl)
         Me.Parent = parentCtl
 
-        SetControlBoxVisibility(DirectCast(Me.ParentForm, Form).MaximizeBox,
-                                DirectCast(Me.ParentForm, Form).MinimizeBox,
-                                    DirectCast(Me.ParentForm, Form).ControlBox, False)
+        SetControlBoxVisibility(Me.ParentForm.MaximizeBox,
+                                Me.ParentForm.MinimizeBox,
+                                    Me.ParentForm.ControlBox, False)
 
         ' Raises the form's minimum to at least the bar height plus 50, and a width of 200,
         ' keeping any larger existing values. E.g. a 96-tall bar and a MinimumSize of 0x0 give
@@ -377,7 +377,7 @@ Public Class NewTitleBar
 
         ' Only writes when something changed, so a sufficient minimum is left untouched.
         If newHeight <> minHeight OrElse newWidth <> minWidth Then
-            DirectCast(Me.ParentForm, Form).MinimumSize = New Size(newWidth, newHeight)
+            Me.ParentForm.MinimumSize = New Size(newWidth, newHeight)
         End If
 
         ' Padding by the border size keeps docked content off the 3-pixel edge.
@@ -477,7 +477,7 @@ Public Class NewTitleBar
         If Not (TypeOf Me.Parent Is Form) Then Exit Sub
 
         If Not (Me.ParentForm.FormBorderStyle = FormBorderStyle.Sizable OrElse
-                DirectCast(Me.ParentForm, Form).FormBorderStyle = FormBorderStyle.SizableToolWindow OrElse
+                Me.ParentForm.FormBorderStyle = FormBorderStyle.SizableToolWindow OrElse
                 Me.ParentForm.FormBorderStyle = FormBorderStyle.None) Then
             Exit Sub
         End If
@@ -497,7 +497,7 @@ Public Class NewTitleBar
             ' lastSize is saved only when the form is not already half-snapped, so a restore
             ' returns to the size from before the first snap rather than the half-screen size.
             If Not _TitleIsMoving Then
-                lastSize = DirectCast(Me.ParentForm, Form).Size
+                lastSize = Me.ParentForm.Size
             End If
 
             DirectCast(Me.Parent, Form).Location = New Point(DirectCast(Me.Parent, Form).Location.X, 0)
@@ -540,7 +540,7 @@ Public Class NewTitleBar
                 If cursorPos.X < 1 Then
 
                     If Not _TitleIsMoving Then
-                        lastSize = DirectCast(Me.ParentForm, Form).Size
+                        lastSize = Me.ParentForm.Size
                     End If
 
                     If Me._Resizable Then
@@ -725,7 +725,7 @@ Public Class NewTitleBar
 
         ' Only Normal shows the maximise glyph; Maximized, Minimized or no parent form shows the
         ' restore glyph.
-        If Me.ParentForm IsNot Nothing AndAlso DirectCast(Me.ParentForm, Form).WindowState = FormWindowState.Normal Then
+        If Me.ParentForm IsNot Nothing AndAlso Me.ParentForm.WindowState = FormWindowState.Normal Then
             ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, AppResources.ImageResources.Maximize_Black,
                                                               New Rectangle(0, 0, picMaximize.Width, picMaximize.Height), ControlBoxImageColor)
         Else

@@ -129,7 +129,7 @@ Step10:
                     ' A blank job number falls back to the first site's full name. This means
                     ' Mappings.CompanyFiles and GarviDex.Sites must each hold at least one entry.
                     JobNumber = If(Mappings.CompanyFiles(0).JobNumber <> "", Mappings.CompanyFiles(0).JobNumber, GarviDex.Sites(0).FullSiteName)
-                    SubmitFilePath = LocOpts.Time.Submitting.SubmitToFileLocation & CStr(WrapIndex(17466)) & CStr(SanitizeFileName(JobNumber)) & CStr(WrapIndex(4832)) & Format(StartDate.AddDays(If(GarviDex.FortnightlyTimesheet, 13, 6)), CStr(WrapIndex(12760))) & StringTable.StringTable.GetMessageText(126218)
+                    SubmitFilePath = LocOpts.Time.Submitting.SubmitToFileLocation & CStr(WrapIndex(17466)) & SanitizeFileName(JobNumber) & CStr(WrapIndex(4832)) & Format(StartDate.AddDays(If(GarviDex.FortnightlyTimesheet, 13, 6)), CStr(WrapIndex(12760))) & StringTable.StringTable.GetMessageText(126218)
                     ' Any earlier submission file for the same job and period end is removed
                     ' before the export writes a new one.
                     If My.Computer.FileSystem.FileExists(SubmitFilePath) Then

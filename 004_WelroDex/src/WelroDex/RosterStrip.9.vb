@@ -150,7 +150,7 @@ Partial Public Class RosterStrip
                 PenA = New Pen(Color.FromArgb(255, 242, 242, 242))
             End If
         Else
-            PenA = CType(GetBlackPen(), Pen)
+            PenA = GetBlackPen()
         End If
 
         DrawRectangleOutline(gr, PenA, RectA)

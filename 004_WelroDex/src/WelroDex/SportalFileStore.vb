@@ -47,8 +47,7 @@ Namespace WelroDex
 
     'Pass this a file name, get back the full binary for storage in the database
     Public Function ConvertFileToBase64(fileName As String) As String
-        Dim strBase64 As String = Convert.ToBase64String(System.IO.File.ReadAllBytes(fileName))
-        Return strBase64
+        Return Convert.ToBase64String(System.IO.File.ReadAllBytes(fileName))
     End Function
 
     Sub New(ByVal SiteCode As String, ByVal VirtualPathForStorage As String)

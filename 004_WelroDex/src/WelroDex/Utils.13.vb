@@ -36,7 +36,7 @@ Partial Public Class Utils
             wRdr.Dispose()
             Return True
         Catch ex As Exception
-            MessageBoxCompat.ShowMessage(ParentForm, CStr(ex.Message), MsgBoxStyle.OkOnly, Nothing)
+            MessageBoxCompat.ShowMessage(ParentForm, ex.Message, MsgBoxStyle.OkOnly, Nothing)
             Return False
         End Try
     End Function
@@ -51,7 +51,7 @@ Partial Public Class Utils
             Return True
         Catch ex As Exception
             ' Silent suppresses the message box; the False return still signals the failure.
-            If Not Silent Then MessageBoxCompat.ShowMessage(ParentForm, CStr(ex.Message), MsgBoxStyle.OkOnly, Nothing)
+            If Not Silent Then MessageBoxCompat.ShowMessage(ParentForm, ex.Message, MsgBoxStyle.OkOnly, Nothing)
             Return False
         End Try
 
@@ -141,7 +141,7 @@ Partial Public Class Utils
             RemoveHandler lvControl.ColumnClick, AddressOf lvcolumnClicka
             AddHandler lvControl.ColumnClick, AddressOf lvcolumnClicka
         Catch ex As Exception
-            MessageBoxCompat.ShowMessage(ParentForm, CStr(ex.Message), MsgBoxStyle.OkOnly, Nothing)
+            MessageBoxCompat.ShowMessage(ParentForm, ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
     End Sub
 

@@ -96,7 +96,7 @@ Partial Public Class Utils
             Get
                 ' Returns the raw text of the sixth field. The setter needs a value that CInt
                 ' accepts.
-                Return CObj(Split(Info, ",")(5))
+                Return Split(Info, ",")(5)
             End Get
             Set(value As Object)
                 Info = ms(5, CInt(value))

@@ -236,7 +236,7 @@ Partial Public Class Utils
         If index <> -1 Then Return index
         For i As Integer = 0 To combo.Items.Count - 1
             Dim row As DataRowView = TryCast(combo.Items(i), DataRowView)
-            If row IsNot Nothing AndAlso row.Row.Table.Columns.Count > 1 AndAlso CStr(row(1).ToString()) = itemCode Then Return i
+            If row IsNot Nothing AndAlso row.Row.Table.Columns.Count > 1 AndAlso row(1).ToString() = itemCode Then Return i
         Next
         Return -1
     End Function

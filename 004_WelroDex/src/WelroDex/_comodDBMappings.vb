@@ -59,7 +59,7 @@ Module _comodDBMappings
             col = payUse.Columns(idx)
             If (col.UseAltRate = True) Then
                 If (col.MapToMYOB = True) Then
-                    GblVar = CStr(col.NameOrAltBaseRate)
+                    GblVar = col.NameOrAltBaseRate
                     outStaffLevelMYOBMap = True
                     ' Under Xero the staff code gets a fixed text prefix. Without Xero it is
                     ' returned bare.
@@ -99,7 +99,7 @@ Module _comodDBMappings
             col = payUse.Columns(idx)
             If (col.UseAltRate = True) Then
                 If (col.MapToMYOB = True) Then
-                    GblVar = CStr(col.NameOrAltBaseRate)
+                    GblVar = col.NameOrAltBaseRate
                     outStaffLevelMYOBMap = True
                     If (_comodMain.UsingXero(RunningParallel) = True) Then
                         Return StringTable.StringTable.GetMessageText(643720) & stfUse.GetMYOBCodeForAltHourlyRate(GblVar, RunningParallel)
@@ -138,7 +138,7 @@ Module _comodDBMappings
         If (MapIdx <> -1) Then
             If (payUse.Columns(MapIdx).UseAltRate = True) Then
                 If (payUse.Columns(MapIdx).MapToMYOB = True) Then
-                    GblVar = CStr(WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.NameOrAltBaseRate(payUse.Columns(MapIdx)))
+                    GblVar = WelroDex.PayGroupUtilsv2_0.modAPIPayGroupv2_0.NameOrAltBaseRate(payUse.Columns(MapIdx))
                     outStaffLevelMYOBMap = True
                     PayrollCode = ""
                     ' ParallelPayrollCode is used when running in parallel, PayrollCode otherwise.
@@ -217,7 +217,7 @@ Module _comodDBMappings
             col = payUse.Columns(idx)
             If (col.UseAltRate = True) Then
                 If (col.MapToMYOB = True) Then
-                    GblVar = CStr(col.NameOrAltBaseRate)
+                    GblVar = col.NameOrAltBaseRate
                     outStaffLevelMYOBMap = True
                     result = stfUse.GetMYOBCodeForAltHourlyRate(GblVar, False)
                     If (_comodMain.UsingXero(False) = True) Then

@@ -218,7 +218,7 @@ Partial Module _comodMain
                             ' Roles are cut to their first four characters to fit the cell.
                             If role <> "" AndAlso role.Length > 4 Then role = role.Substring(0, 4)
                             cdTimeSpan.Body.Text = Start & LABEL_TO & Finish & LABEL_SPACE & role
-                            cdTotalHours.Body.Text = CStr(Format(thisPeriod(s).Span.Minutes / 60, FORMAT_DISPLAY_DECIMAL2)) & "h"
+                            cdTotalHours.Body.Text = Format(thisPeriod(s).Span.Minutes / 60, FORMAT_DISPLAY_DECIMAL2) & "h"
                             MemberDetailArray(s).Cells.Add(cdTimeSpan) : MemberDetailArray(s).Cells.Add(cdTotalHours)
                             ' Hours are rounded to two decimals before adding, so totals sum
                             ' rounded values: three 50-minute splits add 0.83 three times, giving

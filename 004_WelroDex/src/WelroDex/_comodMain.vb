@@ -309,11 +309,11 @@ Partial Public Module _comodMain
         ' Minutes are dropped only when they are exactly zero; the result is always lower case.
         If TrimIfNoMinutes Then
             If DateTime.Minute = 0 Then
-                Return CStr(Format(DateTime, "htt")).ToLower()
+                Return Format(DateTime, "htt").ToLower()
             End If
         End If
 
-        Return CStr(Format(DateTime, "h:mmtt")).ToLower()
+        Return Format(DateTime, "h:mmtt").ToLower()
 
     End Function
 

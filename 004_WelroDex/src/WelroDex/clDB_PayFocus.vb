@@ -85,8 +85,7 @@ Public Class clDB_PayFocus
             Me.Staff.Add(PayRecord)
 
             ' Index of the record just appended. It stays valid only until Staff is replaced.
-            Dim iIddx As Integer = Me.Staff.Count - 1
-            Return iIddx
+            Return Me.Staff.Count - 1
         End Function
         Public Function STR() As String
             ' Output is a header line, then each staff block, with separators only between blocks.

@@ -535,7 +535,7 @@ Namespace WelroDex
             If EmployType.ToUpper.StartsWith(Me.Meridian.Item(n).EmployTypePrefix) Then
                 ' An empty JobClass acts as a wildcard and accepts the rule whatever its
                 ' JobClassContains. Otherwise the containment check ignores case.
-                If JobClass = "" OrElse CStr(JobClass).ToUpper.Contains(CStr(Me.Meridian.Item(n).JobClassContains).ToUpper) Then
+                If JobClass = "" OrElse JobClass.ToUpper.Contains(Me.Meridian.Item(n).JobClassContains.ToUpper) Then
                     'check for payroll group existance.
                     If PayGroups.IndexOfGroup(Me.Meridian.Item(n).PayGroup) = -1 Then
                         ' A rule naming a pay group that does not exist is skipped, so a later

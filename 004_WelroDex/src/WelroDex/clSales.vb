@@ -140,7 +140,7 @@ Public Class clSales
 
         Dim k As New _coclsKounta
         ' An empty interface store code falls back to the Ralderex store code.
-        Dim storeID As String = If(CStr(GlobalSettings.POSInterfaceSettings.StoreCode) = "", LocOpts.RalderexStoreCode, CStr(GlobalSettings.POSInterfaceSettings.StoreCode))
+        Dim storeID As String = If(GlobalSettings.POSInterfaceSettings.StoreCode = "", LocOpts.RalderexStoreCode, GlobalSettings.POSInterfaceSettings.StoreCode)
 
         k.GetSalesData(Nothing, storeID, CurrentDate, daysIndex, rtVals, "")
 
@@ -160,7 +160,7 @@ Public Class clSales
 
 
         ' The flag passed is the inverse of UseSales. The desktop path is also handed to the call.
-        d.GetSalesData(GlobalSettings.POSInterfaceSettings.Credentials.Username, GlobalSettings.POSInterfaceSettings.Credentials.Password, GlobalSettings.POSInterfaceSettings.StoreID, Not SiteSettings.UseSales, CurrentDate, daysIndex, rtVals, CType(My.Computer.FileSystem.SpecialDirectories.Desktop, String), ErrorMessage)
+        d.GetSalesData(GlobalSettings.POSInterfaceSettings.Credentials.Username, GlobalSettings.POSInterfaceSettings.Credentials.Password, GlobalSettings.POSInterfaceSettings.StoreID, Not SiteSettings.UseSales, CurrentDate, daysIndex, rtVals, My.Computer.FileSystem.SpecialDirectories.Desktop, ErrorMessage)
         If ErrorMessage <> "" Then Throw New Exception(ErrorMessage)
 
 
@@ -173,7 +173,7 @@ Public Class clSales
         ReDim rtVals(daysIndex)
         Dim ErrorMessage As String = ""
         Dim h As New HandL.clHandL
-        Dim Username As String = DirectCast(GlobalSettings.POSInterfaceSettings.Credentials, POSSalesSettings.clPOSInterfaceCredentials).Username
+        Dim Username As String = GlobalSettings.POSInterfaceSettings.Credentials.Username
         Dim Password As String = GlobalSettings.POSInterfaceSettings.Credentials.Password
 
         h.GetSalesData(Cloud.Session.modSession.Username, Username, Password, GlobalSettings.POSInterfaceSettings.StoreID, Not SiteSettings.UseSales, CurrentDate, daysIndex, rtVals, ErrorMessage)
@@ -210,10 +210,10 @@ Public Class clSales
 
                 For counter As Integer = 0 To daysIndex
                     Try
-                        If CStr(GlobalSettings.POSInterfaceSettings.StoreCode) = "" Then
+                        If GlobalSettings.POSInterfaceSettings.StoreCode = "" Then
                             StoreCode = LocOpts.RalderexStoreCode
                         Else
-                            StoreCode = CStr(GlobalSettings.POSInterfaceSettings.StoreCode)
+                            StoreCode = GlobalSettings.POSInterfaceSettings.StoreCode
                         End If
 
                         SalesArray = New List(Of clsRalderexData)
@@ -587,8 +587,7 @@ Public Class clSales
         ' Weekday with Monday first gives 1 to 7, so DaysThisWeek runs from Monday 0 to Sunday 6.
         ' Friday gives 4, and with StartingWeekDayIndex 2 the result is (7 - 2 + 4) Mod 7 = 2. The
         ' added 7 keeps the dividend non-negative.
-        Dim DaysDiff As Integer = ((7 - GarviDex.StartingWeekDayIndex) + DaysThisWeek) Mod 7
-        Return DaysDiff
+        Return ((7 - GarviDex.StartingWeekDayIndex) + DaysThisWeek) Mod 7
     End Function
 
 

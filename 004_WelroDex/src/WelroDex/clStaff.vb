@@ -127,8 +127,7 @@ Namespace WelroDex
                 ' The replacement takes item's rawAPI_ID as it is. No new ID is assigned, and the
                 ' ID held by the replaced entry is not carried over.
                 MyBase.Item(n) = Clone(item)
-                Dim entReturn As Entry = MyBase.Item(n)
-                Return entReturn
+                Return MyBase.Item(n)
             End If
         Next
 

@@ -467,8 +467,7 @@ Public Class clsBulkStaffFileImportAudit
     Private Function Sha256OfText(ByVal promisearray As String) As Byte()
         Using sha As SHA256 = SHA256.Create()
             Dim callerBytes As Byte() = Encoding.UTF8.GetBytes(promisearray)
-            Dim hashedCallerBytes As Byte() = sha.ComputeHash(callerBytes)
-            Return hashedCallerBytes
+            Return sha.ComputeHash(callerBytes)
         End Using
 
     End Function

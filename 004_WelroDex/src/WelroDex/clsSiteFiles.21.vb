@@ -150,7 +150,7 @@ Partial Public Class clsSiteFiles
                 Return mFunctionResult
             End Get
             Set(ByVal value As Object)
-                mFunctionResult = CType(value, Object)
+                mFunctionResult = value
                 ' Storing a result restarts the five-minute age window, as does setting a param.
                 mLastUpdated = Now
             End Set

@@ -460,7 +460,7 @@ Partial Public Class clsSiteFiles
     End Function
 
     Friend Shared Sub SetFunctionResult(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, clCachedFunctionValues).FunctionResult = DirectCast(value, Object)
+        DirectCast(target, clCachedFunctionValues).FunctionResult = value
     End Sub
 
     Friend Shared Function GetSiteCount(ByVal target As Object) As Integer

@@ -132,7 +132,7 @@ Partial Public Module modConvertToPrintableData
                 If AllowToAdd Then
                     ' An empty PayGroupName accepts every row. Otherwise the staff member's pay
                     ' group name must equal it.
-                    If CompareStrings(PayGroupName, "", False) = 0 OrElse PayGroupName = CStr(GetPayGroupName(SelectedStaff, SupTim.Rows(Row).StaffCode)) Then
+                    If CompareStrings(PayGroupName, "", False) = 0 OrElse PayGroupName = GetPayGroupName(SelectedStaff, SupTim.Rows(Row).StaffCode) Then
 
                         ' SelectedGroup stays Nothing when PayGroupName is not a group in
                         ' PayGroup.

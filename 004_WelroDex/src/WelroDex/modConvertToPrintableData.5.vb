@@ -61,7 +61,7 @@ Partial Public Module modConvertToPrintableData
                 FindStaffIndex(staff, submittedData.Rows(rowIndex).StaffCode, True)
                 ' The groupName argument is overwritten here with each staff member's own pay
                 ' group name.
-                groupName = CStr(GetPayGroupName(staff, submittedData.Rows(rowIndex).StaffCode))
+                groupName = GetPayGroupName(staff, submittedData.Rows(rowIndex).StaffCode)
                 sectionGroup = Nothing
                 groupIndex = payGroup.IndexOfGroup(groupName)
                 If groupIndex <> -1 Then

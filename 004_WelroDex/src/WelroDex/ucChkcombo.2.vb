@@ -188,19 +188,19 @@ Partial Public Class ucChkcombo
 
     Public ReadOnly Property _SelectedItems As ListBox.SelectedObjectCollection
         Get
-            Return CType(Me.cb.SelectedItems, ListBox.SelectedObjectCollection)
+            Return Me.cb.SelectedItems
         End Get
     End Property
 
     Public Property _SelectedItem As Object
         Get
             Dim ocb As CheckedListBox
-            ocb = CType(Me.cb, CheckedListBox)
-            Return CType(ocb.SelectedItem, Object)
+            ocb = Me.cb
+            Return ocb.SelectedItem
         End Get
         Set(ByVal value As Object)
             Dim ocb As CheckedListBox
-            ocb = CType(Me.cb, CheckedListBox)
+            ocb = Me.cb
             ocb.SelectedItem = value
         End Set
     End Property
@@ -242,7 +242,7 @@ Partial Public Class ucChkcombo
 
     Public Shadows Property DisplayMember As String
         Get
-            Return CType(Me.cb.DisplayMember, String)
+            Return Me.cb.DisplayMember
         End Get
         Set(ByVal value As String)
             cb.DisplayMember = value
@@ -252,7 +252,7 @@ Partial Public Class ucChkcombo
 
     Public Shadows Property ValueMember As String
         Get
-            Return CType(_ChkListBox.ValueMember, String)
+            Return _ChkListBox.ValueMember
         End Get
         Set(ByVal value As String)
             _ChkListBox.ValueMember = value
@@ -360,20 +360,20 @@ Partial Public Class ucChkcombo
     End Sub
 
     Public Function Add(ByVal Item As Object, ByVal IsChecked As Boolean) As Integer
-        Return CType(Me.cb, CheckedListBox).Items.Add(Item, IsChecked)
+        Return Me.cb.Items.Add(Item, IsChecked)
 
     End Function
 
     Public Sub SetItemChecked(ByVal Index As Integer, ByVal Checked As Boolean)
 
-        CType(Me.cb, CheckedListBox).SetItemChecked(Index, Checked)
+        Me.cb.SetItemChecked(Index, Checked)
 
         ' Clearing the selection first makes the next line a real change even when Index was
         ' already selected, since a ListBox raises its selection events only when the index
         ' actually changes.
         _ChkListBox.SelectedIndex = -1
 
-        CType(Me.cb, CheckedListBox).SelectedIndex = Index
+        Me.cb.SelectedIndex = Index
 
         SetSelItems()
 
@@ -392,11 +392,11 @@ Partial Public Class ucChkcombo
 
         Dim i As Integer
 
-        For i = 0 To CType(Me.cb, CheckedListBox).Items.Count - 1
+        For i = 0 To Me.cb.Items.Count - 1
 
             ' Matches on the item's ToString text without regard to case. Only the first match is
             ' changed, and a name with no match does nothing.
-            If CStr(CType(Me.cb, CheckedListBox).Items.Item(i).ToString.ToUpper) = CStr(Name.ToString.ToUpper) Then
+            If Me.cb.Items.Item(i).ToString.ToUpper = Name.ToString.ToUpper Then
 
                 SetItemChecked(i, Checked)
                 Exit Sub

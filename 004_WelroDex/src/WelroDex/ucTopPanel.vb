@@ -77,7 +77,7 @@ Public Class ucTopPanel
         Me.ParentForm.FormBorderStyle = Windows.Forms.FormBorderStyle.None
         Me.cmdMax.Visible = Me.ParentForm.MaximizeBox
         Me.cmdMin.Visible = Me.ParentForm.MinimizeBox
-        Me.cmdClose.Visible = CType(Me.ParentForm, Form).ControlBox
+        Me.cmdClose.Visible = Me.ParentForm.ControlBox
 
         If Not Me.ParentForm.ControlBox Then
             Me.MainToolStrip.Visible = False
@@ -240,7 +240,7 @@ Public Class ucTopPanel
 
     Public Sub MinMax(ByVal Sender As Object, ByVal e As EventArgs)
         If (Me.ParentForm IsNot Nothing And Sender Is Me.cmdMin) Then
-            CType(Me.ParentForm, Form).WindowState = FormWindowState.Minimized
+            Me.ParentForm.WindowState = FormWindowState.Minimized
         End If
 
         If (Me.ParentForm IsNot Nothing And Sender Is Me.cmdMax) Then
@@ -253,8 +253,8 @@ Public Class ucTopPanel
         End If
 
         If (Sender Is Me.lblcaption Or Sender Is Me.MainToolStrip) Then
-            If (CType(Me.ParentForm, Form).WindowState = FormWindowState.Maximized) Then
-                CType(Me.ParentForm, Form).WindowState = FormWindowState.Normal
+            If (Me.ParentForm.WindowState = FormWindowState.Maximized) Then
+                Me.ParentForm.WindowState = FormWindowState.Normal
                 Me.Invalidate()
             Else
                 Me.ParentForm.WindowState = FormWindowState.Maximized
@@ -262,7 +262,7 @@ Public Class ucTopPanel
         End If
 
         If (Sender Is Me.cmdClose) Then
-            CType(Me.ParentForm, Form).Close()
+            Me.ParentForm.Close()
         End If
 
         Me.ShowMaxIcon(False)
@@ -278,10 +278,10 @@ Public Class ucTopPanel
 
         If (Me.ParentForm IsNot Nothing And sender Is Me.cmdMax) Then
             If (Me.ParentForm.WindowState = FormWindowState.Maximized) Then
-                CType(Me.ParentForm, Form).WindowState = FormWindowState.Normal
+                Me.ParentForm.WindowState = FormWindowState.Normal
                 Me.Invalidate()
             Else
-                CType(Me.ParentForm, Form).WindowState = FormWindowState.Maximized
+                Me.ParentForm.WindowState = FormWindowState.Maximized
             End If
         End If
 

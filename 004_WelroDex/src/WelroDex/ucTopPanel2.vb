@@ -232,7 +232,7 @@ Public Class ucTopPanel2
         Me.Dock = DockStyle.Top
         ' FormBorder must be read before the border is set to None below. StopDrag, Maximise and
         ' the double-click handler all test this saved value, not the live one.
-        RefForm = CType(Me.ParentForm, Form)
+        RefForm = Me.ParentForm
         FormBorder = Me.ParentForm.FormBorderStyle
 
         ' Each DoSetup call adds these handlers again, so it must run once per control.
