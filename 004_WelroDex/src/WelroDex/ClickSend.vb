@@ -365,7 +365,7 @@ Public Class ClickSend
                 If ClickSend.GetResponse(hRequest, jr, ErrorText) Then
                     Replies.RemoveAt(i)
                 Else
-                    Errors = Errors & If(Errors = "", "", Chr(10)) & ErrorText
+                    Errors = Errors & If(Errors = "", "", vbLf) & ErrorText
                     Result = False
                 End If
             Next
@@ -423,8 +423,8 @@ Public Class ClickSend
             Dim Recip As String = Recipient.Replace("+", "")
 
             Dim UnCommitted As String = Message
-            UnCommitted = UnCommitted.Replace(Chr(10), "")
-            UnCommitted = UnCommitted.Replace(Chr(13), "")
+            UnCommitted = UnCommitted.Replace(vbLf, "")
+            UnCommitted = UnCommitted.Replace(vbCr, "")
             UnCommitted = UnCommitted.Replace("", "")
             UnCommitted = UnCommitted.Replace("", "")
 

@@ -195,7 +195,7 @@ Partial Public Class PayrollExporter
                                                 If oGroupDB = "" Then
                                                     rptTitle = vbCrLf & IIf(bAltRate = True, ":ATMD:", "") & udtGrp.Name & " - " & udtCols(j).NameOrAlias &
                                                     IIf(bAltRate = True, " (" & FullName(sUser, udtStaff, False, False, False, True, False, False, False, False) & ")", "") &
-                                                    " is required for the column name for this Time Sheet." & Chr(13) & Chr(13)
+                                                    " is required for the column name for this Time Sheet." & vbCr & vbCr
                                                     Return True
                                                 End If
                                         End Select

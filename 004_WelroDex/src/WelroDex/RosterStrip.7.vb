@@ -160,11 +160,11 @@ Namespace WelroDex
         Private Function GetFirstVisibleDeptIndex() As Integer
             Dim i As Integer
 
-            ' Department items are the menu items whose name begins with Chr(10). Their Tag holds
+            ' Department items are the menu items whose name begins with vbLf. Their Tag holds
             ' the index into mbDeptVisible, and that index is what is returned.
             For i = 0 To mnuRightClick.Items.Count - 1
                 If TypeOf mnuRightClick.Items.Item(i) Is ToolStripMenuItem Then
-                    If mnuRightClick.Items(i).Name <> "" AndAlso mnuRightClick.Items(i).Name.Substring(0, 1) = Chr(10) Then
+                    If mnuRightClick.Items(i).Name <> "" AndAlso mnuRightClick.Items(i).Name.Substring(0, 1) = vbLf Then
                         If mbDeptVisible(CInt(mnuRightClick.Items(i).Tag)) Then
                             Return CInt(CType(Me.mnuRightClick.Items(i), ToolStripMenuItem).Tag)
                         End If

@@ -150,7 +150,7 @@ Partial Public Class clDB_Ascender_FTP
         Dim PeriodStartDate As Date = useSubmit.TimeSheetStartDate
 
         Dim ToWrite As String = ""
-        If ToWrite <> "" Then ToWrite &= Chr(13) & Chr(10)
+        If ToWrite <> "" Then ToWrite &= vbCrLf
 
         Dim st As String
         st = Process(SiteName, RunningParallel, Mappings, useSubmit)
@@ -413,13 +413,13 @@ Partial Public Class clDB_Ascender_FTP
                     If IsSpecial Then
                         ' Lines are separated by CR LF, with no break after the last line, so the
                         ' caller can append the whole block directly.
-                        If ToWrite <> "" Then ToWrite &= Chr(13) & Chr(10)
+                        If ToWrite <> "" Then ToWrite &= vbCrLf
                         ' Codes are padded to two characters on the left with zeros and cut to
                         ' two. Example: "5" becomes "05" and "abc" becomes "AB".
                         ToWrite = ToWrite & Batches(iBatch).Lines(iLine).PayCode.Substring(0, 1) & GetString(21468) & EmployeeCode & GetString(134570) & Left(Batches(iBatch).Lines(iLine).PayCode.Substring(2, Batches(iBatch).Lines(iLine).PayCode.Length - 2).ToString.PadLeft(2, "0"c), 2).ToUpper & GetString(21468) & LineHours & GetString(135284)
 
                     ElseIf Batches(iBatch).Lines(iLine).IsLeave Then
-                        If ToWrite <> "" Then ToWrite &= Chr(13) & Chr(10)
+                        If ToWrite <> "" Then ToWrite &= vbCrLf
 
                         LineCode = Batches(iBatch).Lines(iLine).PayCode
                         LeaveType = ""
@@ -455,7 +455,7 @@ Partial Public Class clDB_Ascender_FTP
                         End Select
 
                     Else
-                        If ToWrite <> "" Then ToWrite &= Chr(13) & Chr(10)
+                        If ToWrite <> "" Then ToWrite &= vbCrLf
                         ' Only ordinary hour lines carry the company file. Leave and special lines
                         ' leave it out.
                         ToWrite = ToWrite & GetString(134352) & EmployeeCode & GetString(134360) & Left(Batches(iBatch).Lines(iLine).PayCode.ToString.PadLeft(2, "0"c), 2).ToUpper & GetString(21468) & LineHours & GetString(135310) & CompanyFileName & GetString(134440)
@@ -593,7 +593,7 @@ Partial Public Class clDB_Ascender_FTP
         'SHOW PATH DIALOG IF NOT SHOWN YET
         If Path = "" Then
             Dim fd As New System.Windows.Forms.FolderBrowserDialog
-            fd.Description = "Please provide a file path for your employee timesheet file. This can be any folder on your hard drive." & Chr(13)
+            fd.Description = "Please provide a file path for your employee timesheet file. This can be any folder on your hard drive." & vbCr
             ' Cancelling returns False without an error message, and Path stays empty so the next
             ' store asks again.
             If fd.ShowDialog(mForm) = DialogResult.Cancel Then

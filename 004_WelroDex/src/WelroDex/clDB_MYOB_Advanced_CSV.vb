@@ -222,9 +222,9 @@ Public Class clDB_MYOB_Advanced_CSV
 
 		' CR LF pairs are collapsed to a single CR before splitting on CR. Otherwise each line
 		' after the first would keep a leading LF in its first cell.
-		AllData = Replace(OS.BuildExportText, Chr(13) & Chr(10), Chr(13))
+		AllData = Replace(OS.BuildExportText, vbCrLf, vbCr)
 
-		Lines = Split(AllData, Chr(13))
+		Lines = Split(AllData, vbCr)
 
 		DataGrid.Rows.Count = Lines.Length
 

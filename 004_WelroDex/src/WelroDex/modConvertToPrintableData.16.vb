@@ -195,7 +195,7 @@ Partial Public Module modConvertToPrintableData
             ' Layout depends on how many splits remain after cleaning. Throughout, the day's first
             ' start goes through FirstSplitStartText, starts after a break are printed as bare
             ' times, and only the end printed last in the cell passes True to LastSplitEndText.
-            ' Lines inside one section are separated by Chr(13).
+            ' Lines inside one section are separated by vbCr.
             Select Case splits.Count()
                 Case 1
                     If splits(0).RoleType <> "" Then
@@ -273,7 +273,7 @@ Partial Public Module modConvertToPrintableData
                             ' The first split is stacked in the body and the second in the footer,
                             ' both stretched over the pre column.
                             cdPostBreak.Body.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False)) & _
-                                                    Chr(13) & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & Chr(13) & _
+                                                    vbCr & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & vbCr & _
                                                     splits(0).RoleType
 
                             cdPostBreak.StretchFooterToPreviousColumn = True
@@ -282,8 +282,8 @@ Partial Public Module modConvertToPrintableData
                             ' The footer reuses the first split's role colours. No colour lookup
                             ' is made for splits(1).
                             cdPostBreak.Footer.SetColours(defaultBack, defaultFore)
-                            cdPostBreak.Footer.Text = splits(1).Span.StartTime.ToString(False, False) & Chr(13) & _
-                                                      LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & Chr(13) & _
+                            cdPostBreak.Footer.Text = splits(1).Span.StartTime.ToString(False, False) & vbCr & _
+                                                      LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & vbCr & _
                                                       splits(1).RoleType
 
                         ElseIf breaksThisShift > GarviDex.SplitBreakDifferential AndAlso splits.AllSameRole Then
@@ -326,8 +326,8 @@ Partial Public Module modConvertToPrintableData
                             modConvertToPrintableData.SetColoursForDepartmentAndRole(splits(0).RoleType, defaultFore, defaultBack, pg, pt)
                             cdPostBreak.Header.SetColours(defaultBack, defaultFore)
 
-                            cdPostBreak.Header.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False)) & Chr(13) & _
-                                                      LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & Chr(13) & _
+                            cdPostBreak.Header.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False)) & vbCr & _
+                                                      LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & vbCr & _
                                                       splits(0).RoleType
 
                             cdPostBreak.StretchBodyToPreviousColumn = True
@@ -336,8 +336,8 @@ Partial Public Module modConvertToPrintableData
                             cdPostBreak.Body.SetColours(defaultBack, defaultFore)
                             ' The body keeps the first split's role colours while showing the
                             ' second split's role.
-                            cdPostBreak.Body.Text = splits(1).Span.StartTime.ToString(False, False) & Chr(13) & _
-                                                    LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & Chr(13) & _
+                            cdPostBreak.Body.Text = splits(1).Span.StartTime.ToString(False, False) & vbCr & _
+                                                    LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & vbCr & _
                                                     splits(1).RoleType
 
 
@@ -353,8 +353,8 @@ Partial Public Module modConvertToPrintableData
                             modConvertToPrintableData.SetColoursForDepartmentAndRole(splits(0).RoleType, defaultFore, defaultBack, pg, pt)
 
                             cdPostBreak.Body.SetColours(defaultBack, defaultFore)
-                            cdPostBreak.Body.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False)) & Chr(13) & _
-                                                    LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & Chr(13) & _
+                            cdPostBreak.Body.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False)) & vbCr & _
+                                                    LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & vbCr & _
                                                     splits(0).RoleType
 
 
@@ -370,8 +370,8 @@ Partial Public Module modConvertToPrintableData
                             modConvertToPrintableData.SetColoursForDepartmentAndRole(splits(0).RoleType, defaultFore, defaultBack, pg, pt)
                             cdPostBreak.Header.SetColours(defaultBack, defaultFore)
 
-                            cdPostBreak.Header.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False)) & Chr(13) & _
-                                                      LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & Chr(13) & _
+                            cdPostBreak.Header.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False)) & vbCr & _
+                                                      LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False) & vbCr & _
                                                       splits(0).RoleType
 
                             cdPreBreak.Body.AdjustFont(12, FontStyle.Bold)
@@ -392,8 +392,8 @@ Partial Public Module modConvertToPrintableData
                             cdPostBreak.Footer.AdjustFont(11, FontStyle.Regular)
                             modConvertToPrintableData.SetColoursForDepartmentAndRole(splits(1).RoleType, defaultFore, defaultBack, pg, pt)
                             cdPostBreak.Footer.SetColours(defaultBack, defaultFore)
-                            cdPostBreak.Footer.Text = splits(1).Span.StartTime.ToString(False, False) & Chr(13) & _
-                                                      LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & Chr(13) & _
+                            cdPostBreak.Footer.Text = splits(1).Span.StartTime.ToString(False, False) & vbCr & _
+                                                      LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & vbCr & _
                                                       splits(1).RoleType
 
                         Else
@@ -407,8 +407,8 @@ Partial Public Module modConvertToPrintableData
                             cdPostBreak.Body.AdjustFont(11, FontStyle.Regular)
                             modConvertToPrintableData.SetColoursForDepartmentAndRole(splits(1).RoleType, defaultFore, defaultBack, pg, pt)
                             cdPostBreak.Body.SetColours(defaultBack, defaultFore)
-                            cdPostBreak.Body.Text = splits(1).Span.StartTime.ToString(False, False) & Chr(13) & _
-                                                    LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & Chr(13) & _
+                            cdPostBreak.Body.Text = splits(1).Span.StartTime.ToString(False, False) & vbCr & _
+                                                    LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True) & vbCr & _
                                                     splits(1).RoleType
 
                         End If
@@ -473,8 +473,8 @@ Partial Public Module modConvertToPrintableData
 
                         cdPostBreak.Header.SetColours(defaultBack, defaultFore)
                         cdPostBreak.Header.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Header.Text &= Chr(13) & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False)
-                        cdPostBreak.Header.Text &= Chr(13) & splits(0).RoleType
+                        cdPostBreak.Header.Text &= vbCr & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False)
+                        cdPostBreak.Header.Text &= vbCr & splits(0).RoleType
 
 
                         cdPostBreak.StretchHeaderToPreviousColumn = True
@@ -484,8 +484,8 @@ Partial Public Module modConvertToPrintableData
 
                         cdPostBreak.Body.SetColours(defaultBack, defaultFore)
                         cdPostBreak.Body.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Body.Text &= Chr(13) & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), False)
-                        cdPostBreak.Body.Text &= Chr(13) & splits(1).RoleType
+                        cdPostBreak.Body.Text &= vbCr & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), False)
+                        cdPostBreak.Body.Text &= vbCr & splits(1).RoleType
 
 
                         cdPostBreak.StretchBodyToPreviousColumn = True
@@ -494,8 +494,8 @@ Partial Public Module modConvertToPrintableData
                         cdPostBreak.Footer.Text = splits(2).Span.StartTime.ToString(False, False)
 
                         cdPostBreak.Footer.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Footer.Text &= Chr(13) & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
-                        cdPostBreak.Footer.Text &= Chr(13) & splits(2).RoleType
+                        cdPostBreak.Footer.Text &= vbCr & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
+                        cdPostBreak.Footer.Text &= vbCr & splits(2).RoleType
 
                         cdPostBreak.StretchFooterToPreviousColumn = True
 
@@ -514,8 +514,8 @@ Partial Public Module modConvertToPrintableData
 
                         cdPostBreak.Header.SetColours(defaultBack, defaultFore)
                         cdPostBreak.Header.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Header.Text &= Chr(13) & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False)
-                        cdPostBreak.Header.Text &= Chr(13) & splits(0).RoleType
+                        cdPostBreak.Header.Text &= vbCr & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False)
+                        cdPostBreak.Header.Text &= vbCr & splits(0).RoleType
 
                         cdPostBreak.StretchHeaderToPreviousColumn = True
                         cdPreBreak.Body.AdjustFont(12, FontStyle.Bold)
@@ -532,8 +532,8 @@ Partial Public Module modConvertToPrintableData
                         cdPostBreak.Footer.Text = splits(2).Span.StartTime.ToString(False, False)
 
                         cdPostBreak.Footer.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Footer.Text &= Chr(13) & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
-                        cdPostBreak.Footer.Text &= Chr(13) & splits(2).RoleType
+                        cdPostBreak.Footer.Text &= vbCr & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
+                        cdPostBreak.Footer.Text &= vbCr & splits(2).RoleType
 
                         cdPostBreak.StretchFooterToPreviousColumn = True
 
@@ -565,8 +565,8 @@ Partial Public Module modConvertToPrintableData
                         cdPostBreak.Footer.Text = splits(2).Span.StartTime.ToString(False, False)
 
                         cdPostBreak.Footer.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Footer.Text &= Chr(13) & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
-                        cdPostBreak.Footer.Text &= Chr(13) & splits(2).RoleType
+                        cdPostBreak.Footer.Text &= vbCr & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
+                        cdPostBreak.Footer.Text &= vbCr & splits(2).RoleType
 
                         cdPostBreak.StretchFooterToPreviousColumn = True
 
@@ -583,8 +583,8 @@ Partial Public Module modConvertToPrintableData
                         cdPostBreak.Header.Text = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False))
 
                         cdPostBreak.Header.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Header.Text &= Chr(13) & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False)
-                        cdPostBreak.Header.Text &= Chr(13) & splits(0).RoleType
+                        cdPostBreak.Header.Text &= vbCr & LastSplitEndText(splits(0).EndShiftType, splits(0).Span.EndTime.ToString(False, False), False)
+                        cdPostBreak.Header.Text &= vbCr & splits(0).RoleType
 
                         cdPostBreak.StretchHeaderToPreviousColumn = True
                         cdPostBreak.Header.SetColours(defaultBack, defaultFore)
@@ -632,8 +632,8 @@ Partial Public Module modConvertToPrintableData
                             cdPostBreak.Footer.Text = splits(1).Span.StartTime.ToString(False, False)
 
                             cdPostBreak.Footer.AdjustFont(11, FontStyle.Regular)
-                            cdPostBreak.Footer.Text &= Chr(13) & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True)
-                            cdPostBreak.Footer.Text &= Chr(13) & splits(1).RoleType
+                            cdPostBreak.Footer.Text &= vbCr & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), True)
+                            cdPostBreak.Footer.Text &= vbCr & splits(1).RoleType
 
                             cdPostBreak.StretchFooterToPreviousColumn = True
 
@@ -659,8 +659,8 @@ Partial Public Module modConvertToPrintableData
                             cdPostBreak.Body.Text = splits(1).Span.StartTime.ToString(False, False)
 
                             cdPostBreak.Body.AdjustFont(11, FontStyle.Regular)
-                            cdPostBreak.Body.Text &= Chr(13) & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), False)
-                            cdPostBreak.Body.Text &= Chr(13) & splits(1).RoleType
+                            cdPostBreak.Body.Text &= vbCr & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), False)
+                            cdPostBreak.Body.Text &= vbCr & splits(1).RoleType
 
                             cdPostBreak.StretchBodyToPreviousColumn = True
 
@@ -698,8 +698,8 @@ Partial Public Module modConvertToPrintableData
                         cdPostBreak.Body.AdjustFont(11, FontStyle.Regular)
                         cdPostBreak.Body.Text = splits(1).Span.StartTime.ToString(False, False)
 
-                        cdPostBreak.Body.Text &= Chr(13) & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), False)
-                        cdPostBreak.Body.Text &= Chr(13) & splits(1).RoleType
+                        cdPostBreak.Body.Text &= vbCr & LastSplitEndText(splits(1).EndShiftType, splits(1).Span.EndTime.ToString(False, False), False)
+                        cdPostBreak.Body.Text &= vbCr & splits(1).RoleType
 
                         cdPostBreak.StretchBodyToPreviousColumn = True
                         cdPostBreak.Body.SetColours(defaultBack, defaultFore)
@@ -710,8 +710,8 @@ Partial Public Module modConvertToPrintableData
                         cdPostBreak.Footer.Text = splits(2).Span.StartTime.ToString(False, False)
 
                         cdPostBreak.Footer.AdjustFont(11, FontStyle.Regular)
-                        cdPostBreak.Footer.Text &= Chr(13) & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
-                        cdPostBreak.Footer.Text &= Chr(13) & splits(2).RoleType
+                        cdPostBreak.Footer.Text &= vbCr & LastSplitEndText(splits(2).EndShiftType, splits(2).Span.EndTime.ToString(False, False), True)
+                        cdPostBreak.Footer.Text &= vbCr & splits(2).RoleType
 
                         cdPostBreak.StretchFooterToPreviousColumn = True
                         cdPostBreak.Footer.SetColours(defaultBack, defaultFore)
@@ -786,8 +786,8 @@ Partial Public Module modConvertToPrintableData
                             ' FirstSplitStartText is used only when the role split is also the
                             ' day's first split. Otherwise its start prints as a bare time.
                             If Index = 0 Then temp = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False))
-                            cdPostBreak.Body.Text = temp & Chr(13) & _
-                                                    LastSplitEndText(splits(Index).EndShiftType, splits(Index).Span.EndTime.ToString(False, False), False) & Chr(13) & _
+                            cdPostBreak.Body.Text = temp & vbCr & _
+                                                    LastSplitEndText(splits(Index).EndShiftType, splits(Index).Span.EndTime.ToString(False, False), False) & vbCr & _
                                                     splits(Index).RoleType
 
                             cdPostBreak.StretchFooterToPreviousColumn = False
@@ -808,8 +808,8 @@ Partial Public Module modConvertToPrintableData
 
                             Dim temp As String = splits(Index).Span.StartTime.ToString(False, False)
                             If Index = 0 Then temp = FirstSplitStartText(splits(0).EndShiftType, splits(0).Span.StartTime.ToString(False, False))
-                            cdPostBreak.Header.Text = temp & Chr(13) & _
-                                                      LastSplitEndText(splits(Index).EndShiftType, splits(Index).Span.EndTime.ToString(False, False), False) & Chr(13) & _
+                            cdPostBreak.Header.Text = temp & vbCr & _
+                                                      LastSplitEndText(splits(Index).EndShiftType, splits(Index).Span.EndTime.ToString(False, False), False) & vbCr & _
                                                       splits(Index).RoleType
 
 
