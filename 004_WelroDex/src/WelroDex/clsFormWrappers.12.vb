@@ -350,13 +350,13 @@ Partial Public Class clsFormWrappers
                 c1.ColumnFormat = CStr(LookupText(496520))
                 c1.WordWrap = True
                 c1.WordWrapColWidth = ColumnWidth
-                SetColumnVisible5(c1, True)
+                SetColumnVisible(c1, True)
                 c1.AllowDraggingForColumn = False
 
                 ' When showing times, the numeric date column is hidden and a text column 1.5
                 ' times as wide (105) is shown in its place.
                 If CType(GetTimesRadio(Me), RadioButton).Checked Then
-                    SetColumnVisible5(c1, False)
+                    SetColumnVisible(c1, False)
                     With GridActions.addColumn(CStr(DateHeading & LookupText(578030)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
                         .WordWrap = True
                         .WordWrapColWidth = CInt(ColumnWidth * 1.5)
@@ -417,7 +417,7 @@ Partial Public Class clsFormWrappers
             GridActions.ShowGrandTotal = True
 
             _ReportGroup.ShowGroups = True
-            SetFilterRow5(_ReportGroup, True)
+            SetFilterRow(_ReportGroup, True)
 
             TitleValuesChanged(Nothing, Nothing)
 

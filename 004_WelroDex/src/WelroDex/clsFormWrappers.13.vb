@@ -50,7 +50,7 @@ Partial Public Class clsFormWrappers
             dr(ts) += Count
         End Sub
 
-        Friend Shared Sub SetColumnVisible5(ByVal target As Object, ByVal value As Boolean)
+        Friend Shared Sub SetColumnVisible(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, clGRidActions.ClColumnProperties).Visible = value
         End Sub
 
@@ -62,7 +62,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(target, frmRGHourlyStaffCosts).rdTimes
         End Function
 
-        Friend Shared Sub SetFilterRow5(ByVal target As Object, ByVal value As Boolean)
+        Friend Shared Sub SetFilterRow(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, FlexGroupControl).FilterRow = value
         End Sub
     End Class
@@ -117,7 +117,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
         End Function
 
-        Friend Shared Function GetReportGroup2(ByVal target As Object) As Object
+        Friend Shared Function GetReportGroup(ByVal target As Object) As Object
             Return DirectCast(target, frmRGAvgHourlyStaffCosts).ReportGroup
         End Function
 
@@ -149,7 +149,7 @@ Partial Public Class clsFormWrappers
             DirectCast(target, FlexGroupControl).AllowSorting = value
         End Sub
 
-        Friend Shared Sub SetFilterRow2(ByVal target As Object, ByVal value As Boolean)
+        Friend Shared Sub SetFilterRow(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, FlexGroupControl).FilterRow = value
         End Sub
 

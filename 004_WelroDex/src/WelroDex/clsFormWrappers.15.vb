@@ -86,7 +86,7 @@ Partial Public Class clsFormWrappers
 
             MakeDataTable(StringResources2.StringTable.GetMessageText(52312))
 
-            CType(GetReportGroup2(Me), FlexGroupControl).RemoveFilterRow()
+            CType(GetReportGroup(Me), FlexGroupControl).RemoveFilterRow()
             SetAllowSorting(_ReportGroup, True)
             SetAllowFiltering(ReportGrid, False)
             ShowTotalsAtTop = True
@@ -437,8 +437,8 @@ Partial Public Class clsFormWrappers
             GridActions.addColumn(CStr(LookupString(67442)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).IsPrivate = True
 
             GridActions.ShowGrandTotal = True
-            SetShowGroups(GetReportGroup2(Me), True)
-            SetFilterRow2(_ReportGroup, True)
+            SetShowGroups(GetReportGroup(Me), True)
+            SetFilterRow(_ReportGroup, True)
 
             TitleValuesChanged(Nothing, Nothing)
 

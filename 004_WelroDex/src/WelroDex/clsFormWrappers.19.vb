@@ -158,14 +158,14 @@ Namespace WelroDex
                 ' prints on its own pages.
                 If ByDepartment Then
                     Dim DeptColumn As clGRidActions.ClColumnProperties = GridActions.addColumn(StringTable.StringTable.GetMessageText(319492), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-                    SetColumnPageBreak4(DeptColumn, True)
-                    SetColumnGroupBy4(DeptColumn, True)
+                    SetColumnPageBreak(DeptColumn, True)
+                    SetColumnGroupBy(DeptColumn, True)
                 Else
                     GridActions.addColumn(StringTable.StringTable.GetMessageText(44968), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).IsPrivate = True
                 End If
 
                 GridActions.ShowGrandTotal = True
-                SetShowGroups(GetReportGroup4(Me), True)
+                SetShowGroups(GetReportGroup(Me), True)
                 _ReportGroup.FilterRow = True
                 TitleValuesChanged(Nothing, Nothing)
 
@@ -197,15 +197,15 @@ Namespace WelroDex
                 Return DirectCast(target, frmRGConfirmedDays).chkIncludeIncompleteTS
             End Function
 
-            Friend Shared Function GetReportGroup4(ByVal target As Object) As Object
+            Friend Shared Function GetReportGroup(ByVal target As Object) As Object
                 Return DirectCast(target, frmRGConfirmedDays).ReportGroup
             End Function
 
-            Friend Shared Sub SetColumnGroupBy4(ByVal target As Object, ByVal value As Boolean)
+            Friend Shared Sub SetColumnGroupBy(ByVal target As Object, ByVal value As Boolean)
                 DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
             End Sub
 
-            Friend Shared Sub SetColumnPageBreak4(ByVal target As Object, ByVal value As Boolean)
+            Friend Shared Sub SetColumnPageBreak(ByVal target As Object, ByVal value As Boolean)
                 DirectCast(target, clGRidActions.ClColumnProperties).PageBreak = value
             End Sub
         End Class

@@ -176,7 +176,7 @@ Namespace WelroDex
                                         If Not RestrictsDepartments(ThisSiteInfo) OrElse ThisSiteInfo.AllDepartmentsAccessible() OrElse IsEmployeeInAllowedDepartments(ThisSiteInfo, ClockStaffListItem) Then
                                             _StaffListItem.modAPIStaffListItem.FullName(ThisSiteInfo.SiteCode, ClockStaffListItem, IsChecked(GetSurnameFirstNameRadio2(Me)), False, _comodMain.UsingXero(False), IsPayroll(), False, False, False, False)
                                             modAPIStaffv2_0.IndexOf(ThisSiteInfo.Site_Stafflist(), StaffId, True)
-                                            DefaultDepartment = CStr(ResolveDefaultDepartment2(ClockStaffListItem, ThisSiteInfo.SiteCode, _comodFiles.GarviDex))
+                                            DefaultDepartment = CStr(ResolveDefaultDepartment(ClockStaffListItem, ThisSiteInfo.SiteCode, _comodFiles.GarviDex))
                                             ' db is reused here as the shift index once pairing is
                                             ' finished.
                                             For db = 0 To ClockIns.Count - 1

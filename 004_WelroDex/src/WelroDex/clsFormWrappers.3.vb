@@ -12,7 +12,7 @@ Partial Public Class clsFormWrappers
         Inherits frmRGClockOnDeptandRole
 
         ''' <summary>
-        ''' Shared by every form of this type. IsInstanceNull8 and GetInstance8 only read it.
+        ''' Shared by every form of this type. IsInstanceNull and GetInstance only read it.
         ''' </summary>
         Private Shared _cachedInstance As frmRGClockOnDepartmentandRoleMobileOnly
 
@@ -43,11 +43,11 @@ Partial Public Class clsFormWrappers
             Next
         End Sub
 
-        Friend Shared Function IsInstanceNull8() As Boolean
+        Friend Shared Function IsInstanceNull() As Boolean
             Return _cachedInstance Is Nothing
         End Function
 
-        Friend Shared Function GetInstance8() As frmRGClockOnDepartmentandRoleMobileOnly
+        Friend Shared Function GetInstance() As frmRGClockOnDepartmentandRoleMobileOnly
             Return _cachedInstance
         End Function
 
@@ -101,7 +101,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(list, List(Of ObsaTo.Core.ClockTimes)).Count
         End Function
 
-        Friend Shared Function GetDayListCount2(ByVal dayList As Object) As Integer
+        Friend Shared Function GetDayListCount(ByVal dayList As Object) As Integer
             Return DirectCast(dayList, ObsaTo.Core.ClockTimes.DayList).Count
         End Function
 
@@ -128,7 +128,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(list, ObsaTo.Core.APIIDList(Of ObsaTo.Core.ClockTimes.ClockTime)).Count
         End Function
 
-        Friend Shared Function GetClockTimeListCount2(ByVal list As Object) As Integer
+        Friend Shared Function GetClockTimeListCount(ByVal list As Object) As Integer
             Return DirectCast(list, List(Of ObsaTo.Core.ClockTimes.ClockTime)).Count
         End Function
 
@@ -160,7 +160,7 @@ Partial Public Class clsFormWrappers
             Return _comodMain.IsPayroll()
         End Function
 
-        Friend Shared Function ResolveDefaultDepartment2(ByVal staff As Object, ByVal value As Object, ByVal settings As Object) As Object
+        Friend Shared Function ResolveDefaultDepartment(ByVal staff As Object, ByVal value As Object, ByVal settings As Object) As Object
             Return StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDefaultDepartment(DirectCast(staff, ObsaTo.Core.StaffListItem), DirectCast(value, String), DirectCast(settings, clGarviDexSettings))
         End Function
 
@@ -176,7 +176,7 @@ Partial Public Class clsFormWrappers
         ''' 2, and swapping the dates gives -2. dayOfWeek and weekOfYear affect only week-based
         ''' intervals.
         ''' </summary>
-        Friend Shared Function GetDateDifference2(ByVal interval As DateInterval, ByVal date1 As Date, ByVal date2 As Date, ByVal dayOfWeek As FirstDayOfWeek, ByVal weekOfYear As FirstWeekOfYear) As Long
+        Friend Shared Function GetDateDifference(ByVal interval As DateInterval, ByVal date1 As Date, ByVal date2 As Date, ByVal dayOfWeek As FirstDayOfWeek, ByVal weekOfYear As FirstWeekOfYear) As Long
             Return DateDiff(interval, date1, date2, dayOfWeek, weekOfYear)
         End Function
 
@@ -192,7 +192,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(list, SortedList(Of String, List(Of ObsaTo.Core.Roster.Split))).Count
         End Function
 
-        Friend Shared Function SplitString3(ByVal text As Object, ByVal separators As Object) As Object
+        Friend Shared Function SplitString(ByVal text As Object, ByVal separators As Object) As Object
             Return DirectCast(text, String).Split(DirectCast(separators, Char()))
         End Function
 
@@ -223,15 +223,15 @@ Partial Public Class clsFormWrappers
         ''' Parses with the current culture's date rules. Text that cannot be parsed throws
         ''' InvalidCastException.
         ''' </summary>
-        Friend Shared Function ParseDate2(ByVal text As Object) As Date
+        Friend Shared Function ParseDate(ByVal text As Object) As Date
             Return CDate(DirectCast(text, String))
         End Function
 
-        Friend Shared Function GetRows3(ByVal grid As Object) As Object
+        Friend Shared Function GetRows(ByVal grid As Object) As Object
             Return DirectCast(grid, C1.Win.C1FlexGrid.C1FlexGridBase).Rows
         End Function
 
-        Friend Shared Function GetFixedRowCount2(ByVal rows As Object) As Integer
+        Friend Shared Function GetFixedRowCount(ByVal rows As Object) As Integer
             Return DirectCast(rows, C1.Win.C1FlexGrid.RowCollection).Fixed
         End Function
 
@@ -258,7 +258,7 @@ Partial Public Class clsFormWrappers
         ''' <summary>
         ''' Returns the same reference as the value passed in.
         ''' </summary>
-        Friend Shared Function CopyObjectValue3(ByVal value As Object) As Object
+        Friend Shared Function CopyObjectValue(ByVal value As Object) As Object
             Return value
         End Function
 
@@ -294,7 +294,7 @@ Partial Public Class clsFormWrappers
             ReportTitle = CStr(GetIndexedValue(1036948))
             BaseReportName = CStr(GetIndexedValue(1036948))
             ' The times control is hidden for this variant only.
-            SetVisible4(GetTimesControl(Me), False)
+            SetVisible(GetTimesControl(Me), False)
             ' Totals are computed once the report has been built. Adding them earlier would total
             ' an empty grid.
             AddHandler ReportReady, AddressOf DoTotals
@@ -326,7 +326,7 @@ Partial Public Class clsFormWrappers
             Global.WelroDex.frmRGMultiSiteTimeSheet.SetPageBreak(columnProperties, value)
         End Sub
 
-        Friend Shared Function GetReportGroup8(ByVal target As Object) As Object
+        Friend Shared Function GetReportGroup(ByVal target As Object) As Object
             Return DirectCast(target, frmRGRosterHoursRENNEVEL).ReportGroup
         End Function
 
@@ -338,11 +338,11 @@ Partial Public Class clsFormWrappers
             DirectCast(target, C1.Win.C1FlexGrid.C1FlexGrid).AllowFiltering = value
         End Sub
 
-        Friend Shared Sub SetNumericAction4(ByVal target As Object, ByVal value As clGRidActions.ClColumnProperties.ecolNumericActions)
+        Friend Shared Sub SetNumericAction(ByVal target As Object, ByVal value As clGRidActions.ClColumnProperties.ecolNumericActions)
             DirectCast(target, clGRidActions.ClColumnProperties).NumericAction = value
         End Sub
 
-        Friend Shared Sub SetVisible4(ByVal target As Object, ByVal value As Boolean)
+        Friend Shared Sub SetVisible(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, Control).Visible = value
         End Sub
 

@@ -66,8 +66,8 @@ Partial Public Class clsFormWrappers
 
             strOrg = Cloud.Session.modSession.Username
             MakeDataTable(StringTable.StringTable.GetMessageText(52312))
-            RemoveFilterRow3(GetReportGroup8(Me))
-            SetAllowSorting(GetReportGroup8(Me), True)
+            RemoveFilterRow3(GetReportGroup(Me))
+            SetAllowSorting(GetReportGroup(Me), True)
             SetAllowFiltering(ReportGrid, False)
             ShowTotalsAtTop = True
             ' Copies are taken before any site is loaded and written back at the end, so per-site
@@ -385,7 +385,7 @@ Partial Public Class clsFormWrappers
                 ' suffix. Each grid column therefore matches the data column filled above.
                 dateCaption = SRPeriodSel.dtpStart.Value.Date.AddDays(dayNo).ToString(StringTable.StringTable.GetMessageText(1037056))
                 dayCol = GridActions.addColumn(dateCaption, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-                SetNumericAction4(dayCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
+                SetNumericAction(dayCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
                 dayCol.ColumnFormat = StringTable.StringTable.GetMessageText(496520)
                 dayCol.WordWrap = True
                 dayCol.WordWrapColWidth = colWidth
@@ -406,7 +406,7 @@ Partial Public Class clsFormWrappers
                     s += 1
                     weekTotalAdded = True
                     Dim weekCol As clGRidActions.ClColumnProperties = GridActions.addColumn(weekCaption, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-                    SetNumericAction4(weekCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
+                    SetNumericAction(weekCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
                     weekCol.ColumnFormat = StringTable.StringTable.GetMessageText(496520)
                     weekCol.WordWrap = True
                     weekCol.WordWrapColWidth = colWidth
@@ -418,19 +418,19 @@ Partial Public Class clsFormWrappers
             If Not weekTotalAdded Then
                 weekCaption = StringTable.StringTable.GetMessageText(246926) & s.ToString() & StringTable.StringTable.GetMessageText(257816)
                 Dim lastWeekCol As clGRidActions.ClColumnProperties = GridActions.addColumn(weekCaption, True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-                SetNumericAction4(lastWeekCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
+                SetNumericAction(lastWeekCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
                 lastWeekCol.ColumnFormat = StringTable.StringTable.GetMessageText(496520)
                 lastWeekCol.WordWrap = True
                 lastWeekCol.WordWrapColWidth = colWidth
             End If
 
             Dim totalCol As clGRidActions.ClColumnProperties = GridActions.addColumn(StringTable.StringTable.GetMessageText(579404), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-            SetNumericAction4(totalCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
+            SetNumericAction(totalCol, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
             totalCol.ColumnFormat = StringTable.StringTable.GetMessageText(496520)
             totalCol.WordWrap = True
             totalCol.WordWrapColWidth = colWidth
             GridActions.ShowGrandTotal = True
-            CType(GetReportGroup8(Me), FlexGroupControl).FilterRow = False
+            CType(GetReportGroup(Me), FlexGroupControl).FilterRow = False
             TitleValuesChanged(Nothing, Nothing)
             CompilerShims.RosterHelpers.UnlockForm(Nothing, strOrg, True, False)
             _comodFiles.GarviDex = savedSettings

@@ -98,17 +98,17 @@ Partial Public Class clsFormWrappers
             Next
 
             _columnPrefix = StringTable.StringTable.GetMessageText(1037646)
-            SetChecked3(GetShowTerminated(Me), True)
-            SetChecked3(GetNonTerminated(Me), True)
-            SetChecked3(GetIncludePayrollStaff(Me), True)
-            SetChecked3(GetNonPayrollStaff(Me), True)
-            SetChecked3(GetIncludeIncompleteTS(Me), True)
-            SetChecked3(chkShowJobNumber, True)
+            SetChecked(GetShowTerminated(Me), True)
+            SetChecked(GetNonTerminated(Me), True)
+            SetChecked(GetIncludePayrollStaff(Me), True)
+            SetChecked(GetNonPayrollStaff(Me), True)
+            SetChecked(GetIncludeIncompleteTS(Me), True)
+            SetChecked(chkShowJobNumber, True)
             ' CType throws InvalidCastException if the returned control is not a CheckBox.
             CType(GetDept(Me), CheckBox).Checked = False
             CType(GetRole(Me), CheckBox).Checked = True
             rdSurnameFirstName.Checked = True
-            SetChecked3(chkShowAllHours, True)
+            SetChecked(chkShowAllHours, True)
             chkShowAllHours.Visible = True
         End Sub
 
@@ -188,7 +188,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(target, frmRGIsuzujobCosting).chkShowTerminated
         End Function
 
-        Friend Shared Sub SetChecked3(ByVal target As Object, ByVal value As Boolean)
+        Friend Shared Sub SetChecked(ByVal target As Object, ByVal value As Boolean)
             DirectCast(target, CheckBox).Checked = value
         End Sub
 

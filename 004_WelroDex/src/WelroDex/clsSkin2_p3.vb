@@ -5,7 +5,7 @@ Partial Public Class clsSkin2
     ''' Restyles ThisForm in the current theme. It returns without changes under NoTheme, and
     ''' returns after the button pass when the form has no visible buttons of its own.
     ''' </summary>
-    Public Sub SkinControlMain1(ByRef Item As Form, Optional AlternatePanelColors As Boolean = False)
+    Public Sub SkinControlMain(ByRef Item As Form, Optional AlternatePanelColors As Boolean = False)
         Dim hdrFontSize As Integer
         Dim lnkFontSize As Integer
         Dim textColor As Color?
