@@ -169,7 +169,7 @@ Partial Public Module _comodMain
         ' two-week cycle when it is true.
         If OTExists Then
             FourWeekStartDate = WeekStartDate.AddDays(-14)
-            mEightFourTow.TwoWeekTS = CType(ShowRosterDialog(Form, UseRosterIfTimesheetDoesntExist, True, SiteName,
+            mEightFourTow.TwoWeekTS = CType(GetSubmittedPeriodReport(Form, UseRosterIfTimesheetDoesntExist, True, SiteName,
                                                              1, FourWeekStartDate, SwitchBack, False), clSubmitted)
         ElseIf payUse.UseTwoWkOT Then
             If IsWeekly Then
@@ -205,12 +205,12 @@ Partial Public Module _comodMain
                 tSpan = WeekStartDate - FourWeekOTWeekStart
                 wksAgo = CInt(tSpan.Days / 7 + 1)
                 If IsWeekly Then
-                    mEightFourTow.FourWeekTS = CType(ShowRosterPrompt(Form, UseRosterIfTimesheetDoesntExist, SiteName, wksAgo - 1,
+                    mEightFourTow.FourWeekTS = CType(GetSubmittedReport(Form, UseRosterIfTimesheetDoesntExist, SiteName, wksAgo - 1,
                                         FourWeekOTWeekStart, SwitchBack, False), clSubmitted)
                 Else
                     ' In period mode, 1 is passed once the week is more than 2 weeks into the
                     ' cycle, otherwise 0.
-                    mEightFourTow.FourWeekTS = CType(ShowRosterDialog(Form, UseRosterIfTimesheetDoesntExist, False, SiteName, If(wksAgo > 2, 1, 0),
+                    mEightFourTow.FourWeekTS = CType(GetSubmittedPeriodReport(Form, UseRosterIfTimesheetDoesntExist, False, SiteName, If(wksAgo > 2, 1, 0),
                         FourWeekOTWeekStart, SwitchBack, False), clSubmitted)
                 End If
             End If
@@ -233,13 +233,13 @@ Partial Public Module _comodMain
                     ' EightWeekTS unset.
                     Select Case numWeeksAgo
                         Case 1, 2
-                            mEightFourTow.EightWeekTS = CType(ShowRosterDialog(Form, UseRosterIfTimesheetDoesntExist, False, SiteName,
+                            mEightFourTow.EightWeekTS = CType(GetSubmittedPeriodReport(Form, UseRosterIfTimesheetDoesntExist, False, SiteName,
                                                                   0, EightWeekOTWeekStart, SwitchBack, False), clSubmitted)
                         Case 3, 4
-                            mEightFourTow.EightWeekTS = CType(ShowRosterDialog(Form, UseRosterIfTimesheetDoesntExist, False, SiteName,
+                            mEightFourTow.EightWeekTS = CType(GetSubmittedPeriodReport(Form, UseRosterIfTimesheetDoesntExist, False, SiteName,
                                                                   1, EightWeekOTWeekStart, SwitchBack, False), clSubmitted)
                         Case 5, 6
-                            mEightFourTow.EightWeekTS = CType(ShowRosterDialog(Form, UseRosterIfTimesheetDoesntExist, False, SiteName,
+                            mEightFourTow.EightWeekTS = CType(GetSubmittedPeriodReport(Form, UseRosterIfTimesheetDoesntExist, False, SiteName,
                                                                   2, EightWeekOTWeekStart, SwitchBack, False), clSubmitted)
                         Case 7, 8
                             mEightFourTow.EightWeekTS = ClockOn.Rules.ClockOnHelpers.BuildSubmittedPeriodReport(Form, UseRosterIfTimesheetDoesntExist, False, SiteName,

@@ -487,12 +487,12 @@ argumentNames As Object, typeArguments As Object, copyBack As Object) As Object
         Return DirectCast(payGroup, clGroups.clPayGroup).ExceptionUses4WeeksWorked()
     End Function
 
-    Friend Function ShowRosterDialog(ownerForm As Object, flag1 As Boolean, flag2 As Boolean, text As Object, number As Integer, startDate As Date, flag3 As Boolean, flag4 As Boolean) As Object
-        Return Global.ClockOn.Rules.ClockOnHelpers.BuildSubmittedPeriodReport(DirectCast(ownerForm, Form), flag1, flag2, DirectCast(text, String), number, startDate, flag3, flag4)
+    Friend Function GetSubmittedPeriodReport(ownerForm As Object, isMainUser As Boolean, ignoreBaseTimesheet As Boolean, username As Object, numOfSubmitted As Integer, startDate As Date, produceCosts As Boolean, userHasViewHourlyRates As Boolean) As Object
+        Return Global.ClockOn.Rules.ClockOnHelpers.BuildSubmittedPeriodReport(DirectCast(ownerForm, Form), isMainUser, ignoreBaseTimesheet, DirectCast(username, String), numOfSubmitted, startDate, produceCosts, userHasViewHourlyRates)
     End Function
 
-    Friend Function ShowRosterPrompt(ownerForm As Object, flag1 As Boolean, text As Object, number As Integer, startDate As Date, flag2 As Boolean, flag3 As Boolean) As Object
-        Return Global.ClockOn.Rules.ClockOnHelpers.BuildSubmittedReport(DirectCast(ownerForm, Form), flag1, DirectCast(text, String), number, startDate, flag2, flag3)
+    Friend Function GetSubmittedReport(ownerForm As Object, isMainUser As Boolean, username As Object, numOfSubmitted As Integer, startDate As Date, produceCosts As Boolean, userHasViewHourlyRates As Boolean) As Object
+        Return Global.ClockOn.Rules.ClockOnHelpers.BuildSubmittedReport(DirectCast(ownerForm, Form), isMainUser, DirectCast(username, String), numOfSubmitted, startDate, produceCosts, userHasViewHourlyRates)
     End Function
 
     Friend Function GetRunningProcesses() As Object
