@@ -109,19 +109,19 @@ Partial Public Class Utils
 
                 Dim subt As Integer
                 For subt = 0 To TotalColumns.Count - 1
-                    Dim temp1 As Double = 0
+                    Dim cellValue As Double = 0
                     ' DBNull counts as 0. A non-numeric value makes CDbl throw, which ends the
                     ' load with a message.
                     If IsDBNull(LvRow(TotalColumns(subt))) Then
-                        temp1 = 0
+                        cellValue = 0
                     Else
-                        temp1 = CDbl(LvRow(TotalColumns(subt)))
+                        cellValue = CDbl(LvRow(TotalColumns(subt)))
                     End If
                     Dim lvlAdd As Integer
                     For lvlAdd = 0 To Group.Count - 1
-                        SubTtl(lvlAdd, subt) += temp1
+                        SubTtl(lvlAdd, subt) += cellValue
                     Next
-                    GrandTotal(subt) += temp1
+                    GrandTotal(subt) += cellValue
                 Next
                 Dim DataRow As DataRow = Result.NewRow
                 With DataRow

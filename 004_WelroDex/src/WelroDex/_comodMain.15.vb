@@ -76,14 +76,14 @@ Partial Public Module _comodMain
     End Function
 
     Public Function GetStringToNameEmployee(ByVal LowerCase As Boolean) As String
-        Dim String_Renamed As String = ""
+        Dim employeeTerm As String = ""
 
-        String_Renamed = "Employee"
+        employeeTerm = "Employee"
 
-        If LowerCase Then String_Renamed = String_Renamed.ToLower
+        If LowerCase Then employeeTerm = employeeTerm.ToLower
 
 
-        Return String_Renamed
+        Return employeeTerm
     End Function
 
     Public Function CheckUserAccessCanAccessDepartment(ByVal mAccess As clAccess,

@@ -290,18 +290,18 @@ Partial Public Module _comodMain
         _comodFiles.AppCredentials.APIKey = LoginAPIKey
         _comodFiles.AppCredentials.APISecret = LoginAPISecret
 
-        Dim item1 As clAccess.User
+        Dim loginUser As clAccess.User
 
-        item1 = New clAccess.User(Username2, Password2)
+        loginUser = New clAccess.User(Username2, Password2)
         ' When no item matched, the first site's details stand in and the user is flagged as
         ' lacking the main site.
-        item1.MainSiteUnavailable = Not MainSiteFound
+        loginUser.MainSiteUnavailable = Not MainSiteFound
 
         _comodFiles.Access.PureAPIMainSiteIsCentralisedPayrollBureau = IsCentralisedPayrollBureau
 
-        ApplyApiPermissions(item1, LoginUsername, perms)
+        ApplyApiPermissions(loginUser, LoginUsername, perms)
 
-        item1.AvailableSiteNames = New List(Of String)()
+        loginUser.AvailableSiteNames = New List(Of String)()
 
         If g.ForceMFA Then
             outForceMFA = True
@@ -341,9 +341,9 @@ Partial Public Module _comodMain
 
             _comodFiles.Access.Sites.Add(itmSite)
 
-            item1.AvailableSiteNames.Add(item.Name)
+            loginUser.AvailableSiteNames.Add(item.Name)
 
-            ApplyApiPermissions(item1, item.Name, item.Permissions)
+            ApplyApiPermissions(loginUser, item.Name, item.Permissions)
 
             item = Nothing
         Next
@@ -351,7 +351,7 @@ Partial Public Module _comodMain
         _comodFiles.Access.LoadAllSites = UseCrossRoster
         _comodFiles.Access.IncludeAvailability = UseCrossAvail
 
-        _comodFiles.Access.Users.Add(item1)
+        _comodFiles.Access.Users.Add(loginUser)
         _comodFiles.Access.ForceLoggedInUserIndex(0)
 
         ' This replaces the earlier value. Email2 is set only on the two engineer paths, so a

@@ -113,9 +113,9 @@ Public Class clDB_Pay_Pack
 
                         ' Go through each column (work type)
                         For Col = 0 To useSubmit.Columns.Count - 1
-                            Dim col_Renamed = useSubmit.Columns(Col)
+                            Dim payColumn = useSubmit.Columns(Col)
 
-                            If col_Renamed.ShowOnTimesheet AndAlso Not col_Renamed.DoNotFeedToPayroll Then
+                            If payColumn.ShowOnTimesheet AndAlso Not payColumn.DoNotFeedToPayroll Then
                                 ' The employee line is added at the first exportable column, even
                                 ' if every column turns out to be zero minutes. A staff code that
                                 ' appears in two rows makes AddEmployeeRecord throw.
@@ -135,13 +135,13 @@ Public Class clDB_Pay_Pack
                                 If Mins <> 0 Then
                                     Dim Hrs As Single = CSng(Mins / 60)
 
-                                    Dim MyobIndex = IndexOfMapping(BaseHourlyName, Mappings.Mappings, Group.Name, col_Renamed.Name, GarviDex)
+                                    Dim MyobIndex = IndexOfMapping(BaseHourlyName, Mappings.Mappings, Group.Name, payColumn.Name, GarviDex)
                                     Dim AccCode = ""
                                     Dim AccType = ""
                                     ' The default grouping applies unless the mapped category
                                     ' carries a third "~" part.
                                     Dim myobFF As String = cDalnovioPayPackv85.cDispOptions.defGroupingCode
-                                    Dim ColName As String = col_Renamed.Name
+                                    Dim ColName As String = payColumn.Name
                                     If MyobIndex <> -1 Then
                                         AccCode = Mappings.Mappings(MyobIndex).MYOBPayCategory
                                     Else : AccCode = "" : End If
@@ -166,7 +166,7 @@ Public Class clDB_Pay_Pack
                                     ' "~". The problem is collected rather than thrown, so every
                                     ' unmapped staff and column pair can be listed in one message.
                                     If AccCode = "" Then
-                                        StaffNodes.Add(BridaToStaffFirstname & StrTable.GetMessageText(4832) & BridaToStaffSurname & " has not been mapped for payroll-feed column '" & col_Renamed.Name & "'." & Chr(13) & Chr(10))
+                                        StaffNodes.Add(BridaToStaffFirstname & StrTable.GetMessageText(4832) & BridaToStaffSurname & " has not been mapped for payroll-feed column '" & payColumn.Name & "'." & vbCrLf)
                                     Else
                                         Select Case AccType
                                             Case StrTable.GetMessageText(67422)
@@ -183,7 +183,7 @@ Public Class clDB_Pay_Pack
 
                                             Case Else
 
-                                                Dim Mult = AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(col_Renamed, categoryUse)
+                                                Dim Mult = AwardUtilsv2_0.modAPIAwardv2_0.GetMultiplier(payColumn, categoryUse)
                                                 ' Rate only reaches the file when
                                                 ' cDispOptions.sendBaseRate is True.
                                                 OutCSV.AddHourRecord(BridaToStaffCode, Hrs, Rate, AccCode, Mult, myobFF)
@@ -278,14 +278,14 @@ Public Class clDB_Pay_Pack
 
                         ' Go through each column (work type)
                         For Col = 0 To useSubmit.Columns.Count - 1
-                            Dim col_Renamed = useSubmit.Columns(Col)
+                            Dim payColumn = useSubmit.Columns(Col)
 
-                            If col_Renamed.ShowOnTimesheet AndAlso Not col_Renamed.DoNotFeedToPayroll Then
+                            If payColumn.ShowOnTimesheet AndAlso Not payColumn.DoNotFeedToPayroll Then
                                 Dim Mins = CInt(useSubmit.Rows(Row).GetSplitColumnMinutes(Col) + useSubmit.Rows(Row).Adjustments(Col) * 60)
 
                                 If Mins <> 0 Then
                                     Dim IsAllowance = False
-                                    Dim MyobIndex = IndexOfMapping(BaseHourlyName, Mappings.Mappings, Group.Name, col_Renamed.Name, GarviDex)
+                                    Dim MyobIndex = IndexOfMapping(BaseHourlyName, Mappings.Mappings, Group.Name, payColumn.Name, GarviDex)
                                     Dim AccCode = ""
                                     If MyobIndex <> -1 Then AccCode = Mappings.Mappings(MyobIndex).MYOBPayCategory
 
@@ -306,7 +306,7 @@ Public Class clDB_Pay_Pack
                                     If IsAllowance Then
                                         If Output <> "" Then Output &= StrTable.GetMessageText(4824)
                                         Output &= StrTable.GetMessageText(162906) & CStr(Mult) & StrTable.GetMessageText(21468) & AccCode & StrTable.GetMessageText(134476) & Format(Mins / 60, StrTable.GetMessageText(134282))
-                                    ElseIf col_Renamed.isLeave Then
+                                    ElseIf payColumn.isLeave Then
                                         Dim LeaveRecord = WriteLeaveRecord(useSubmit.TimeSheetStartDate, useSubmit.Rows(Row), Col)
                                         If LeaveRecord <> "" Then
                                             If Output <> "" Then Output &= StrTable.GetMessageText(4824)
