@@ -18,7 +18,7 @@ Namespace WelroDex.AwardUtilsv2_0
 										 ByVal sDept As String,
 										 ByVal eTimesheet As Timesheet,
 										 ByVal spread As modAPIAwardPaySpreadv2_0.PaySpread,
-										 ByVal x2 As EightFourTwoWeekBaseTS,
+										 ByVal baseTimesheets As EightFourTwoWeekBaseTS,
 										 ByVal bAPINextYear As Boolean,
 										 ByVal bWeeklyAward As Boolean)
 
@@ -137,7 +137,7 @@ Namespace WelroDex.AwardUtilsv2_0
 					End If
 				Next iRole
 
-				Dim context As New AwardContext With {.BaseTimesheet = x2, .Text = rCollated.StaffCode, .Names = workedRoles}
+				Dim context As New AwardContext With {.BaseTimesheet = baseTimesheets, .Text = rCollated.StaffCode, .Names = workedRoles}
 
 				'Overtime
 				If oPayGroup.OT.Use Then
@@ -154,7 +154,7 @@ Namespace WelroDex.AwardUtilsv2_0
 					End If
 					ApplyWrapRules(True, dailyShifts, rCollated, pastTimesheets, oPayGroup, prevSplits, roles, wrapCounts)
 
-					AccumulateOvertime(dateSunday, eClock, rCollated, oPayGroup, x2, roles, sEE_Code)
+					AccumulateOvertime(dateSunday, eClock, rCollated, oPayGroup, baseTimesheets, roles, sEE_Code)
 					MergeAdjacentSplits2(rCollated)
 					ExtractOvertimeSplits(context, dateSunday, dailyShifts, rCollated, pastTimesheets, oPayGroup, roles, otSplits, bWeeklyAward)
 

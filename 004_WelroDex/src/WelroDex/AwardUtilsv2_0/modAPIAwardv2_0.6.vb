@@ -10,7 +10,7 @@ Namespace WelroDex.AwardUtilsv2_0
 
         Partial Public Class Interpreter
 
-            Private Sub AccumulateOvertime(ByVal dCurStartDate As Date, ByVal staff As StaffListItem, ByRef staffRow As CollatedTimesheetRow, ByVal grp As Group, ByVal ts8F2wtsOrNothing As EightFourTwoWeekBaseTS, ByVal roleInOT As List(Of Role), ByVal salExtLeaveDescrp As String)
+            Private Sub AccumulateOvertime(ByVal dCurStartDate As Date, ByVal staff As StaffListItem, ByRef staffRow As CollatedTimesheetRow, ByVal grp As Group, ByVal baseTimesheets As EightFourTwoWeekBaseTS, ByVal roleInOT As List(Of Role), ByVal salExtLeaveDescrp As String)
 
                 Dim calcWkFromRules As Boolean = False
                 ' -1 means a limit is not set. Any configured weekly, fortnight or enabled
@@ -69,8 +69,8 @@ Namespace WelroDex.AwardUtilsv2_0
 
                     ' TryGetValue leaves a row as Nothing when the staff code is missing. That
                     ' period then starts with no carried-in minutes.
-                    If ts8F2wtsOrNothing IsNot Nothing Then
-                        With ts8F2wtsOrNothing
+                    If baseTimesheets IsNot Nothing Then
+                        With baseTimesheets
                             .TwoWeekTS.TryGetValue(staffRow.StaffCode, weeklyRow2W)
                             .FourWeekTS.TryGetValue(staffRow.StaffCode, weeklyRow4W)
                             .EightWeekTS.TryGetValue(staffRow.StaffCode, weeklyRow8W)

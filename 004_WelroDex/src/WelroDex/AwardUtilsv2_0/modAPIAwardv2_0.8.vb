@@ -13,16 +13,16 @@ Partial Public Module modAPIAwardv2_0
         Private Sub ApplyRuleToSplits(ByVal CurrentDate As Date, ByVal AppliesToCol As Integer, ByRef CurrentDay As CollatedTimesheetRow.Day,
                                       ByVal StartDay As Date, ByVal EndDay As Date,
                                       ByVal iSplit As Integer, ByVal iRule As Core.Rule,
-                                      ByVal AtBase As Boolean, ByVal Was17 As Boolean,
+                                      ByVal AtBase As Boolean, ByVal SkipPlainRateColumns As Boolean,
                                       ByVal SubtractStandardHours As Boolean, ByVal IgnorePHConstraints As Boolean)
 
             Dim UsesOTMin As Boolean
 
             If AppliesToCol = -1 Then Exit Sub
 
-            ' A column with multiplier 1 and no alternate rate is skipped when Was17 is set.
+            ' A column with multiplier 1 and no alternate rate is skipped when SkipPlainRateColumns is set.
             If GetColumnMultiplier(_timesheet.PayGroups.Columns(AppliesToCol), _customisedAward) = 1 AndAlso
-                    Not _timesheet.PayGroups.Columns(AppliesToCol).UseAltRate AndAlso Was17 Then
+                    Not _timesheet.PayGroups.Columns(AppliesToCol).UseAltRate AndAlso SkipPlainRateColumns Then
                 Exit Sub
             End If
 

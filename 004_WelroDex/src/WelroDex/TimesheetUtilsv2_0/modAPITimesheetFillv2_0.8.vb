@@ -83,15 +83,15 @@ Partial Public Module modAPITimesheetFillv2_0
             If Not (modAPIStaffListItem.IsInDepartment(staffItem, stDepartment, DepartmentFilter, settings)) Then _ClockIns = New List(Of clClockTimes.clClock)
         End If
 
-        Dim _iModification1 As Integer = 0
-        Dim _iModification2 As Integer = 0
+        Dim _leadingClockOut As Integer = 0
+        Dim _trailingClockIn As Integer = 0
 
         ' A clock-out first or a clock-in last is only treated as carried across midnight when
         ' business hours run to 24:00 or later. Otherwise the clocks are paired strictly in order
         ' from the first one.
         If _ClockIns.Count > 0 AndAlso settings.BusinessHours.Span.EndTime >= New clTime(24, 0) Then
             If Not _ClockIns(0).IsClockIn Then 'Must be a clock out for ending shift then
-                _iModification1 = 1
+                _leadingClockOut = 1
             End If
 
             ' Days before the period's last day look up the next day in week A or week B. On the
@@ -115,7 +115,7 @@ Partial Public Module modAPITimesheetFillv2_0
                                         If .ClockTimes(_cIndex).IsClockIn Then
                                             Exit For 'the time at index _cIndex in the next day's entry time IS a clockin, so exit
                                         Else
-                                            _iModification2 = 1
+                                            _trailingClockIn = 1
                                             Exit For 'the time at index _cIndex in the next day's entry time is NOT a clockin
                                         End If
                                     End If
@@ -132,7 +132,7 @@ Partial Public Module modAPITimesheetFillv2_0
                                         If .ClockTimes(_cIndex).IsClockIn Then
                                             Exit For 'the time at index _cIndex in the next day's entry time IS a clockin, so exit
                                         Else
-                                            _iModification2 = 1
+                                            _trailingClockIn = 1
                                             Exit For 'the time at index _cIndex in the next day's entry time is NOT a clockin
                                         End If
                                     End If
@@ -143,7 +143,7 @@ Partial Public Module modAPITimesheetFillv2_0
                 End If
             Else
                 If ClockInThisEntry IsNot Nothing AndAlso ClockInThisEntry.ClockTimes.Count > 0 AndAlso Not ClockInThisEntry.ClockTimes(0).IsClockIn Then
-                    _iModification2 = 1
+                    _trailingClockIn = 1
                 End If
             End If
         End If
@@ -152,12 +152,12 @@ Partial Public Module modAPITimesheetFillv2_0
         ' missing. Example: clocks out 02:00, in 09:00, out 17:00 and in 22:00 with both
         ' modifications set give (4 + 1 + 1) \ 2 = 3. With no modification, an odd trailing clock
         ' is dropped by the integer division.
-        Dim _numShiftsFromClocks As Integer = (_ClockIns.Count + _iModification1 + _iModification2) \ 2
+        Dim _numShiftsFromClocks As Integer = (_ClockIns.Count + _leadingClockOut + _trailingClockIn) \ 2
         Dim _ClockInDate As Date = date1.AddDays(dayNo).Date
-        ' _iModification1 is only set when _ClockIns has a clock, so _finishDate always has a
+        ' _leadingClockOut is only set when _ClockIns has a clock, so _finishDate always has a
         ' value here. The shift runs from business-hours start on this day to the first clock,
         ' which is a clock-out.
-        If _iModification1 = 1 Then 'add the pre-clock shift (only if it clocks out)
+        If _leadingClockOut = 1 Then 'add the pre-clock shift (only if it clocks out)
             Dim _startDate As Date = settings.BusinessHours.Span.StartTime.ToDate(_ClockInDate, False)
             Dim _finishDate As Date?
             If _ClockIns.Count > 0 Then _finishDate = _ClockIns(0).Time.ToDate(_ClockInDate, False)
@@ -169,19 +169,19 @@ Partial Public Module modAPITimesheetFillv2_0
             Dim ssOpts As List(Of OptAllowance.Input) = Nothing
             ' The pre-clock and final shifts take a clock's allowance inputs as they are. Only the
             ' paired shifts pass them through ValidateInputs.
-            If useOptAllows AndAlso (_iModification1 < _ClockIns.Count) Then ssOpts = _ClockIns(0).OptAllow
-            If siteSettings.PromptForRoleAtClockon AndAlso (_iModification1 < _ClockIns.Count) Then ssRole = _ClockIns(0).ClockedIntoRole
+            If useOptAllows AndAlso (_leadingClockOut < _ClockIns.Count) Then ssOpts = _ClockIns(0).OptAllow
+            If siteSettings.PromptForRoleAtClockon AndAlso (_leadingClockOut < _ClockIns.Count) Then ssRole = _ClockIns(0).ClockedIntoRole
             AddLegacySplit(shift, staffPayGroup, 0, defaultDept,
                                        ssDepartment,
                                        rWkAMShift, Nothing, _startDate, _finishDate.Value, _nextLaterDate, date1, dayNo, payG, settings, siteSettings, allOpts, ssRole, ssOpts)
         End If
 
-        ' Split index i maps to its clock-in at i1 = i * 2 - _iModification1. Indexes 0, 1, 2 read
+        ' Split index i maps to its clock-in at i1 = i * 2 - _leadingClockOut. Indexes 0, 1, 2 read
         ' clocks 0, 2, 4, and after a pre-clock shift indexes 1, 2, 3 read clocks 1, 3, 5. The
         ' upper bound keeps i1 + 1 below _ClockIns.Count, so both values passed as .Value below
         ' are always set.
-        For i As Integer = _iModification1 To _numShiftsFromClocks - 1 - _iModification2 'Ways of getting to each dayno -1 1 3   (0 1 2)    2 4 6
-            Dim i1 As Integer = i * 2 - _iModification1
+        For i As Integer = _leadingClockOut To _numShiftsFromClocks - 1 - _trailingClockIn 'Ways of getting to each dayno -1 1 3   (0 1 2)    2 4 6
+            Dim i1 As Integer = i * 2 - _leadingClockOut
             Dim istartFinishDate As Date? = Nothing
             If i1 > 0 Then istartFinishDate = _ClockIns(i1 - 1).Time.ToDate(_ClockInDate, False)
             Dim deuxiemeOuFinTache As Date? = Nothing 'from WeekA or WeekB
@@ -212,8 +212,8 @@ Partial Public Module modAPITimesheetFillv2_0
                                        rWkAMShift, istartFinishDate, deuxiemeOuFinTache.Value, troisiemeOuMilieuTache.Value, nexttime, date1, dayNo, payG, settings, siteSettings, allOpts, ssRole, ssOpts)
         Next i 'From the loop above
 
-        'Deal with a final clockout at the end of the day (_iModification2).
-        If _iModification2 = 1 Then
+        'Deal with a final clockout at the end of the day (_trailingClockIn).
+        If _trailingClockIn = 1 Then
             ' The final shift runs from the last clock, a clock-in, to business-hours end. It is
             ' added at index _numShiftsFromClocks, after every paired split.
             Dim _finishintDex As Integer = _ClockIns.Count - 1
@@ -225,7 +225,7 @@ Partial Public Module modAPITimesheetFillv2_0
             Dim ssDepartment As String = _ClockIns(_finishintDex).Department
             Dim ssRole As String = ""
             Dim ssOpts As List(Of OptAllowance.Input) = Nothing
-            If useOptAllows AndAlso (_iModification1 < _ClockIns.Count) Then ssOpts = _ClockIns(_finishintDex).OptAllow
+            If useOptAllows AndAlso (_leadingClockOut < _ClockIns.Count) Then ssOpts = _ClockIns(_finishintDex).OptAllow
             If siteSettings.PromptForRoleAtClockon AndAlso (_finishintDex < _ClockIns.Count) Then ssRole = _ClockIns(_finishintDex).ClockedIntoRole
             AddLegacySplit(shift, staffPayGroup, _numShiftsFromClocks, defaultDept,
                                        ssDepartment,
@@ -301,18 +301,18 @@ Partial Public Module modAPITimesheetFillv2_0
         End If
 
         'Deal with a single clockin at the beginning of the day needing to be clocked out at shift end time.
-        Dim _i2Modification1 As Integer = 0
-        Dim _i2Modification2 As Integer = 0
+        Dim _leadingClockOut As Integer = 0
+        Dim _trailingClockIn As Integer = 0
 
         ' This is the same carry-over rule as the settings version, with the midnight test taken
         ' from BusinessHoursIncludeMidnight.
         If _ClockIns.Count > 0 AndAlso modAPIGarviDexSettingsv2_0.BusinessHoursIncludeMidnight(settings.BusinessHours.Span.EndTime) Then
             If Not _ClockIns(0).IsClockIn Then 'Must be a clock out for ending shift then
-                _i2Modification1 = 1
+                _leadingClockOut = 1
             End If
 
             ' This test excludes the period's last day. If the next day falls after week B's end,
-            ' neither lookup below runs and _i2Modification2 stays 0. ClockTimeEntry is only
+            ' neither lookup below runs and _trailingClockIn stays 0. ClockTimeEntry is only
             ' checked from the period's last day on.
             If date1.Date < rosterStartDate.Date.AddDays(If(settings.FortnightlyTimesheet, 13, 6)) Then
                 If _ClockIns(_ClockIns.Count - 1).IsClockIn Then 'Must be a clock in for beginning shift then
@@ -325,7 +325,7 @@ Partial Public Module modAPITimesheetFillv2_0
                                         If .Times(_cIndex).IsClockIn Then
                                             Exit For 'the time at index _cIndex in the next day's entry time IS a clockin, so exit
                                         Else
-                                            _i2Modification2 = 1
+                                            _trailingClockIn = 1
                                             Exit For 'the time at index _cIndex in the next day's entry time is NOT a clockin
                                         End If
                                     End If
@@ -341,7 +341,7 @@ Partial Public Module modAPITimesheetFillv2_0
                                         If .Times(_cIndex).IsClockIn Then
                                             Exit For 'the time at index _cIndex in the next day's entry time IS a clockin, so exit
                                         Else
-                                            _i2Modification2 = 1
+                                            _trailingClockIn = 1
                                             Exit For 'the time at index _cIndex in the next day's entry time is NOT a clockin
                                         End If
                                     End If
@@ -352,16 +352,16 @@ Partial Public Module modAPITimesheetFillv2_0
                 End If
             Else
                 If ClockTimeEntry IsNot Nothing AndAlso ClockTimeEntry.Times.Count > 0 AndAlso Not ClockTimeEntry.Times(0).IsClockIn Then
-                    _i2Modification2 = 1
+                    _trailingClockIn = 1
                 End If
             End If
         End If
         'loop
-        Dim _numShiftsFromClocks As Integer = (_ClockIns.Count + _i2Modification1 + _i2Modification2) \ 2
-        ' _i2Modification1 is only set when _ClockIns has a clock, so _nextLaterDate always has a
+        Dim _numShiftsFromClocks As Integer = (_ClockIns.Count + _leadingClockOut + _trailingClockIn) \ 2
+        ' _leadingClockOut is only set when _ClockIns has a clock, so _nextLaterDate always has a
         ' value. The shift runs from business-hours start on date1 to the first clock, which is a
         ' clock-out.
-        If _i2Modification1 = 1 Then 'add the pre-clock shift (only if it clocks out)
+        If _leadingClockOut = 1 Then 'add the pre-clock shift (only if it clocks out)
             Dim _startDate As New clTime(settings.BusinessHours.Span.StartTime.Hour, settings.BusinessHours.Span.StartTime.Minute)
             ' Only the business-hours start and end are turned into dates on date1. The clock
             ' times are used as the Date values they already carry.
@@ -375,17 +375,17 @@ Partial Public Module modAPITimesheetFillv2_0
             If _ClockIns.Count > 0 Then ssDepartment = _ClockIns(0).Department
             Dim ssRole As String = ""
             Dim ssOpts As List(Of OptAllowance.Input) = Nothing
-            If useOptAllows AndAlso (_i2Modification1 < _ClockIns.Count) Then ssOpts = _ClockIns(0).Opt
-            If userSets.PromptRoleAtClockon AndAlso (_i2Modification1 < _ClockIns.Count) Then ssRole = _ClockIns(0).ClockedIntoRole
+            If useOptAllows AndAlso (_leadingClockOut < _ClockIns.Count) Then ssOpts = _ClockIns(0).Opt
+            If userSets.PromptRoleAtClockon AndAlso (_leadingClockOut < _ClockIns.Count) Then ssRole = _ClockIns(0).ClockedIntoRole
             AddSplit(date1, shift, staffPayGroup, 0, defaultDept,
                                        ssDepartment,
                                        rostershift, Nothing, _finishDate, _nextLaterDate.Value, _nexttime, rosterStartDate, payG, settings, userSets, allOpts, ssRole, ssOpts)
         End If
 
         ' This uses the same mapping as the settings version. Split i reads its clock-in at i * 2
-        ' - _i2Modification1, and the bound keeps _s1f and _s2f set.
-        For i As Integer = _i2Modification1 To _numShiftsFromClocks - 1 - _i2Modification2 'Ways of getting to each dayno -1 1 3   (0 1 2)    2 4 6
-            Dim i1 As Integer = i * 2 - _i2Modification1
+        ' - _leadingClockOut, and the bound keeps _s1f and _s2f set.
+        For i As Integer = _leadingClockOut To _numShiftsFromClocks - 1 - _trailingClockIn 'Ways of getting to each dayno -1 1 3   (0 1 2)    2 4 6
+            Dim i1 As Integer = i * 2 - _leadingClockOut
             Dim _if As Date? = Nothing 'from WeekA or WeekB
             If i1 > 0 Then _if = _ClockIns(i1 - 1).Time
             Dim _s1f As Date? = Nothing 'from WeekA or WeekB
@@ -416,7 +416,7 @@ Partial Public Module modAPITimesheetFillv2_0
         Next i 'From the loop above
 
         'Deal with a final clockout at the end of the day if needed
-        If _i2Modification2 = 1 Then
+        If _trailingClockIn = 1 Then
 
             ' The final shift runs from the last clock, a clock-in, to business-hours end on
             ' date1. It is added at index _numShiftsFromClocks, after every paired split.
@@ -435,7 +435,7 @@ Partial Public Module modAPITimesheetFillv2_0
             Dim ssDepartment As String = _ClockIns(_finishintDex).Department
             Dim ssRole As String = ""
             Dim ssOpts As List(Of OptAllowance.Input) = Nothing
-            If useOptAllows AndAlso (_i2Modification1 < _ClockIns.Count) Then ssOpts = _ClockIns(_finishintDex).Opt
+            If useOptAllows AndAlso (_leadingClockOut < _ClockIns.Count) Then ssOpts = _ClockIns(_finishintDex).Opt
             If userSets.PromptRoleAtClockon AndAlso (_finishintDex < _ClockIns.Count) Then ssRole = _ClockIns(_finishintDex).ClockedIntoRole
             AddSplit(date1, shift, staffPayGroup, _numShiftsFromClocks, defaultDept,
                                        ssDepartment,
