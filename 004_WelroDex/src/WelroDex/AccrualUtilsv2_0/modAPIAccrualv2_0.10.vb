@@ -147,7 +147,7 @@ Partial Public Module modAPIAccrualv2_0
                         'Count the days on which the role was worked
                         Dim DaysWorked As Integer = 0
                         For iH As Integer = 0 To Submitted.Rows(WorkingWeek).Days.Count - 1
-                            If GetRoleMinutes2(Submitted.Rows(WorkingWeek).Days(iH), r.Name, r.InOT <> 0) > 0 Then
+                            If GetRoleMinutes(Submitted.Rows(WorkingWeek).Days(iH), r.Name, r.InOT <> 0) > 0 Then
                                 DaysWorked += 1
                             End If
                         Next
@@ -250,10 +250,6 @@ Partial Public Module modAPIAccrualv2_0
     ''' </summary>
     Friend Function StringToSingle(ByVal a As Object) As Single
         Return CSng(CStr(a))
-    End Function
-
-    Friend Function ScaleIntByFloat(ByVal a As Integer, ByVal b As Single) As Single
-        Return FormatPaddedFloat(a, b)
     End Function
 
     Friend Function GetApplicationInfo(ByVal a As Object) As Object

@@ -295,7 +295,7 @@ Partial Public Module modAPIAccrualv2_0
         Next
     End Sub
 
-    Private Function FormatPaddedFloat(minSize As Integer, value As Single) As Single
+    Private Function RoundToDecimals(minSize As Integer, value As Single) As Single
         ' With a size of 0 the value is rounded to a whole number. CInt rounds halves to even, so
         ' 2.5 gives 2.
         If minSize = 0 Then Return CInt(value)

@@ -51,15 +51,15 @@ Partial Public Module modAPIAccrualv2_0
                     ' Day or week values are used as stored. Anything else is minutes turned into
                     ' hours, so 90 becomes 1.5. Each value is rounded to RoundAccrualsToDP before
                     ' it is applied.
-                    RunningTotal = FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
+                    RunningTotal = RoundToDecimals(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
 
                 Case modEnums.enmAdjustType.ADD_VALUE
                     ' Math.Abs drops the stored sign, so Type alone sets the direction. A stored
                     ' -120 or 120 adds 2 hours here and takes 2 hours in SUBTRACT_VALUE.
-                    RunningTotal += FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Math.Abs(Adjust.Minutes), Math.Abs(Adjust.Minutes) / 60))
+                    RunningTotal += RoundToDecimals(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Math.Abs(Adjust.Minutes), Math.Abs(Adjust.Minutes) / 60))
 
                 Case modEnums.enmAdjustType.SUBTRACT_VALUE
-                    RunningTotal -= FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Math.Abs(Adjust.Minutes), Math.Abs(Adjust.Minutes) / 60))
+                    RunningTotal -= RoundToDecimals(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Math.Abs(Adjust.Minutes), Math.Abs(Adjust.Minutes) / 60))
 
             End Select
 
@@ -81,7 +81,7 @@ Partial Public Module modAPIAccrualv2_0
         If Accrual.MaxMins > 0 Then
             If RunningTotal > Accrual.MaxMins Then RunningTotal = Accrual.MaxMins
         End If
-        Return FormatPaddedFloat(payUse.RoundAccrualsToDP, RunningTotal)
+        Return RoundToDecimals(payUse.RoundAccrualsToDP, RunningTotal)
     End Function
 
     ''' <summary>
@@ -113,9 +113,9 @@ Partial Public Module modAPIAccrualv2_0
 
             ' Process
             If (Adjust.IsSetTo) Then
-                RunningTotal = FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
+                RunningTotal = RoundToDecimals(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
             Else
-                RunningTotal += FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
+                RunningTotal += RoundToDecimals(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
             End If
 
             Adjust = Nothing
@@ -131,7 +131,7 @@ Partial Public Module modAPIAccrualv2_0
         If Accrual.MaxMins > 0 Then
             If RunningTotal > Accrual.MaxMins Then RunningTotal = Accrual.MaxMins
         End If
-        Return FormatPaddedFloat(payUse.RoundAccrualsToDP, RunningTotal)
+        Return RoundToDecimals(payUse.RoundAccrualsToDP, RunningTotal)
     End Function
 
     ''' <summary>
@@ -174,7 +174,7 @@ Partial Public Module modAPIAccrualv2_0
                                 ' Only completed periods are credited. A period still running at
                                 ' the end of atDate adds nothing.
                                 If EndOfWeek <= _LastMidnightBeforeToday Then
-                                    RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                                    RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                                 End If
 
                             End If
@@ -207,7 +207,7 @@ Partial Public Module modAPIAccrualv2_0
                         End If
 
                         ' All set.
-                        RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                        RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                     Loop
 
                 End If
@@ -238,7 +238,7 @@ Partial Public Module modAPIAccrualv2_0
                             ' Adjustments must be in date order for the previous code to work!
                         Else
                             ' All set.
-                            RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                            RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                         End If
 
                         YearGoing = YearGoing.AddYears(1)
@@ -250,7 +250,7 @@ Partial Public Module modAPIAccrualv2_0
                         ' Adjustments must be in date order for the previous code to work!
                     Else
                         ' All set.
-                        If DateDiff(DateInterval.Day, nowDate, RightNow) > 0 AndAlso (nowDate <= atDate) Then RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                        If DateDiff(DateInterval.Day, nowDate, RightNow) > 0 AndAlso (nowDate <= atDate) Then RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                     End If
                 End If
 
@@ -262,7 +262,7 @@ Partial Public Module modAPIAccrualv2_0
                     Dim AccrueDate As DateTime = empStartDate.AddMonths(6).Date
 
                     ' First Accrual on 6 Month date.
-                    If EndOfCurrentDay.Date >= AccrueDate.Date Then RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                    If EndOfCurrentDay.Date >= AccrueDate.Date Then RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
 
                     ' Subsequent Annual Accruals.
                     If EndOfCurrentDay.Date >= AccrueDate.AddYears(1).Date Then
@@ -274,7 +274,7 @@ Partial Public Module modAPIAccrualv2_0
                         ' not hold back any credit here.
                         Do While AccrueDate.AddYears(1).Date <= EndOfCurrentDay.Date
                             AccrueDate = AccrueDate.AddYears(1)
-                            RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                            RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
                         Loop
 
                     End If
@@ -289,7 +289,7 @@ Partial Public Module modAPIAccrualv2_0
 
                 ' First Accrual goes straight in.
                 If empStartDateSet Then
-                    RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                    RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
                     Dim YearGoing As DateTime = empStartDate.Date
                     Do While YearGoing < _LastMidnightBeforeToday
 
@@ -306,7 +306,7 @@ Partial Public Module modAPIAccrualv2_0
                         End If
 
                         ' All set.
-                        RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                        RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
                     Loop
                 End If
 
@@ -345,9 +345,9 @@ Partial Public Module modAPIAccrualv2_0
 
             ' Process
             If (Adjust.IsSetTo) Then
-                RunningTotal = FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjustments.Item(x).Minutes, Adjust.Minutes / 60))
+                RunningTotal = RoundToDecimals(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjustments.Item(x).Minutes, Adjust.Minutes / 60))
             Else
-                RunningTotal += FormatPaddedFloat(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjustments.Item(x).Minutes, Adjust.Minutes / 60))
+                RunningTotal += RoundToDecimals(payUse.RoundAccrualsToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjustments.Item(x).Minutes, Adjust.Minutes / 60))
             End If
 
             Adjust = Nothing
@@ -401,9 +401,9 @@ Partial Public Module modAPIAccrualv2_0
         For x As Integer = 0 To aList.Count - 1
             Dim Adjust As AccrualAdjustment = aList.Item(x)
             If (Adjust.IsSetTo) Then
-                RunningTotal = FormatPaddedFloat(RoundAccrualsToDP, If(isStandardBasis = True, aList.Item(x).Minutes, Adjust.Minutes / 60))
+                RunningTotal = RoundToDecimals(RoundAccrualsToDP, If(isStandardBasis = True, aList.Item(x).Minutes, Adjust.Minutes / 60))
             Else
-                RunningTotal += FormatPaddedFloat(RoundAccrualsToDP, If(isStandardBasis = True, aList.Item(x).Minutes, Adjust.Minutes / 60))
+                RunningTotal += RoundToDecimals(RoundAccrualsToDP, If(isStandardBasis = True, aList.Item(x).Minutes, Adjust.Minutes / 60))
             End If
             Adjust = Nothing
         Next
@@ -427,7 +427,7 @@ Partial Public Module modAPIAccrualv2_0
         If Accrual.MaxMins > 0 Then
             If RunningTotal > Accrual.MaxMins Then RunningTotal = Accrual.MaxMins
         End If
-        Return FormatPaddedFloat(RoundAccrualsToDP, RunningTotal)
+        Return RoundToDecimals(RoundAccrualsToDP, RunningTotal)
     End Function
 
     ''' <summary>
@@ -451,7 +451,7 @@ Partial Public Module modAPIAccrualv2_0
                             If latestAdjustment IsNot Nothing AndAlso (EndOfWeek <= latestAdjustment) Then ' This group has only accrued on a specific event and this event (Adjustment) has not yet occured in this period. Adjustments must be in date order for the previous code to work!
                             Else
                                 If EndOfWeek <= EndOfCurrentDay Then
-                                    RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                                    RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                                 End If
                             End If
                         End If
@@ -468,7 +468,7 @@ Partial Public Module modAPIAccrualv2_0
                         If latestAdjustment IsNot Nothing AndAlso (YearGoing <= latestAdjustment) Then ' This group has only accrued on a specific event and this event (Adjustment) has not yet occured in this period. Adjustments must be in date order for the previous code to work!
                             Continue Do
                         End If
-                        RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                        RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                     Loop
                 End If
             Case Core.AccrualBasis.accrue_fixed_hours_per_year_worked_from_date
@@ -484,14 +484,14 @@ Partial Public Module modAPIAccrualv2_0
                     Do While YearGoing.Year < RightNow.Year
                         If latestAdjustment IsNot Nothing AndAlso (YearGoing <= latestAdjustment) Then ' This group has only accrued on a specific event and this event (Adjustment) has not yet occured in this period. Adjustments must be in date order for the previous code to work!
                         Else
-                            RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                            RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                         End If
                         YearGoing = YearGoing.AddYears(1)
                     Loop
                     If latestAdjustment IsNot Nothing AndAlso (nowDate <= latestAdjustment) Then ' This group has only accrued on a specific event and this event (Adjustment) has not yet occured in this period. Adjustments must be in date order for the previous code to work!
                     Else
                         If DateDiff(DateInterval.Day, nowDate, RightNow) > 0 AndAlso (nowDate <= atDate) Then
-                            RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes / 60)
+                            RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes / 60)
                         End If
                     End If
                 End If
@@ -499,12 +499,12 @@ Partial Public Module modAPIAccrualv2_0
                 If empStartDate.Set Then
                     Dim AccrueDate As DateTime = empStartDate.Value.AddMonths(6).Date
                     If EndOfCurrentDay.Date >= AccrueDate.Date Then
-                        RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                        RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
                     End If
                     If EndOfCurrentDay.Date >= AccrueDate.AddYears(1).Date Then
                         Do While AccrueDate.AddYears(1).Date <= EndOfCurrentDay.Date
                             AccrueDate = AccrueDate.AddYears(1)
-                            RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                            RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
                         Loop
                     End If
                 End If
@@ -513,7 +513,7 @@ Partial Public Module modAPIAccrualv2_0
                 End If
             Case Core.AccrualBasis.top_up_days_each_year_worked
                 If empStartDate.Set Then
-                    RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                    RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
                     Dim YearGoing As DateTime = empStartDate.Value.Date
                     Do While YearGoing < EndOfCurrentDay
                         YearGoing = YearGoing.AddYears(1)
@@ -521,7 +521,7 @@ Partial Public Module modAPIAccrualv2_0
                         If latestAdjustment IsNot Nothing AndAlso (YearGoing <= latestAdjustment) Then ' This group has only accrued on a specific event and this event (Adjustment) has not yet occured in this period. Adjustments must be in date order for the previous code to work!
                             Continue Do
                         End If
-                        RunningTotal += FormatPaddedFloat(roundToDP, accrual.Minutes)
+                        RunningTotal += RoundToDecimals(roundToDP, accrual.Minutes)
                     Loop
                 End If
                 If accrual.MaxMins > 0 Then
@@ -532,18 +532,17 @@ Partial Public Module modAPIAccrualv2_0
     End Function
 
     ''' <summary>
-    ''' Each value is rounded through ScaleIntByFloat, then the resulting total is rounded again
-    ''' with FormatPaddedFloat.
+    ''' Each value is rounded through RoundToDecimals, then the resulting total is rounded again.
     ''' </summary>
     Private Sub ApplyAdjustment(roundToDP As Integer, ByRef runningTotal As Single, adjustment As ObsaTo.Core.AccrualAdjustment)
         Dim Adjust As AccrualAdjustment = adjustment
         If (Adjust.IsSetTo) Then
-            runningTotal = ScaleIntByFloat(roundToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
+            runningTotal = RoundToDecimals(roundToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
         Else
-            runningTotal += ScaleIntByFloat(roundToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
+            runningTotal += RoundToDecimals(roundToDP, If(Adjust.IsDay OrElse Adjust.IsWeek, Adjust.Minutes, Adjust.Minutes / 60))
         End If
         Adjust = Nothing
-        runningTotal = FormatPaddedFloat(roundToDP, runningTotal)
+        runningTotal = RoundToDecimals(roundToDP, runningTotal)
     End Sub
 
 

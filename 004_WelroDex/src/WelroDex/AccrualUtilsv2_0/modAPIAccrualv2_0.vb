@@ -255,7 +255,7 @@ Partial Public Module modAPIAccrualv2_0
         Return target.Count
     End Function
 
-    Friend Function GetRoleMinutes2(ByVal target As clSubmitted.clDay, ByVal roleName As String, ByVal includeRolesInOT As Boolean) As Integer
+    Friend Function GetRoleMinutes(ByVal target As clSubmitted.clDay, ByVal roleName As String, ByVal includeRolesInOT As Boolean) As Integer
         Return target.RoleMinutes(roleName, includeRolesInOT)
     End Function
 

@@ -125,7 +125,7 @@ Namespace WelroDex.MessageBox
                     '
                     SetControlAnchor(Me.SecondButton, System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right)
                     Me.SecondButton.BackColor = System.Drawing.Color.Transparent
-                    SetButtonCursor(Me.SecondButton, GetResourceCursor())
+                    SetButtonCursor(Me.SecondButton, GetSystemHandCursor())
                     SetButtonDialogResult(Me.SecondButton, System.Windows.Forms.DialogResult.OK)
                     SetButtonFlatStyle(Me.SecondButton, System.Windows.Forms.FlatStyle.Flat)
                     SetControlFont(Me.SecondButton, New Font(CStr(GetText(35298)), 9.749999!, System.Drawing.FontStyle.Bold))
@@ -146,7 +146,7 @@ Namespace WelroDex.MessageBox
                     '
                     SetControlAnchor(Me.TertiaryButton, System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right)
                     SetButtonBackColor(Me.TertiaryButton, System.Drawing.Color.Transparent)
-                    SetButtonCursor(Me.TertiaryButton, GetResourceCursor())
+                    SetButtonCursor(Me.TertiaryButton, GetSystemHandCursor())
                     SetButtonDialogResult(Me.TertiaryButton, System.Windows.Forms.DialogResult.OK)
                     Me.TertiaryButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat
                     Me.TertiaryButton.Font = New Font(CStr(GetText(35298)), 9.749999!, System.Drawing.FontStyle.Bold)

@@ -123,7 +123,7 @@ Namespace WelroDex.MessageBox
                     Return WelroDex.NewLook.Colours.modNewLookColours.ALT_ROW
                 End Function
 
-                Friend Shared Function GetResourceCursor() As Cursor
+                Friend Shared Function GetSystemHandCursor() As Cursor
                     Return Cursors.Hand
                 End Function
 

@@ -66,7 +66,7 @@ Namespace WelroDex.RosterUtilsv2_0
                     Dim _ToAdd As New Roster2.RosterRecord
 
                     ' A zero or negative actual sales figure is never added to the record.
-                    If ActualSalesFigure > 0 Then AddItem(_ToAdd, ActualSalesFigure) 'Actual and Projected sales specified in cents
+                    If ActualSalesFigure > 0 Then SetPrimarySite(_ToAdd, ActualSalesFigure) 'Actual and Projected sales specified in cents
 
                     ' Roles are split on IsWorked, and only the worked role names are passed to
                     ' the minutes total below.
@@ -88,7 +88,7 @@ Namespace WelroDex.RosterUtilsv2_0
                     ' In this pattern "/" takes the current culture's date separator.
                     SetRosterDate(_ToAdd, Format(StartDate.AddDays(DayCount), "dd/MM/yyyy"))
                     _ToAdd.SetShiftStart(ChangedRoster.Days(StartDate.AddDays(DayCount)).DepartmentInfo(_comodFiles.GarviDex.CostCentres(CCCount)).ProjectedSales * 100)
-                    SetItems(_ToAdd, Rostering.Calculations.RosterCalculations2.TotalMinutesRostered(ChangedRoster.Days(StartDate.AddDays(DayCount)), PositiveRoundingImbalance, _comodFiles.SiteSettings.Breaks.Use, _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan, _comodFiles.SiteSettings.Breaks.InsertMinutes))
+                    SetShiftEnd(_ToAdd, Rostering.Calculations.RosterCalculations2.TotalMinutesRostered(ChangedRoster.Days(StartDate.AddDays(DayCount)), PositiveRoundingImbalance, _comodFiles.SiteSettings.Breaks.Use, _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan, _comodFiles.SiteSettings.Breaks.InsertMinutes))
                     _LoadedCostCentresData.Add(_ToAdd)
                 Next
             Next

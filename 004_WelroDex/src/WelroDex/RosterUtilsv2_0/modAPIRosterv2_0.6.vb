@@ -114,7 +114,7 @@ Partial Public Module modAPIRosterv2_0
             For J = Roster.Days.Item(Roster.StartDate.AddDays(I)).Shifts.Count - 1 To 0 Step -1
                 ThisStaffShift = Roster.Days.Item(TheDate).Shifts.Item(J)
                 ' Splits are put in start-time order before any are removed or clamped.
-                ThisStaffShift.Splits.Sort(AddressOf CompareSplitStartTimesAltOne)
+                ThisStaffShift.Splits.Sort(AddressOf CompareSplitStartTimes)
                 ' The department names gathered below fall back from the staff member's site
                 ' departments, to the first configured department when departments are in use, to
                 ' ValidDepartments(0).
@@ -289,7 +289,7 @@ Partial Public Module modAPIRosterv2_0
             ' Backwards so that removing the shift at index J does not move shifts still to be
             ' visited.
             For J = Roster.Days.Item(Roster.StartDate.AddDays(I)).Shifts.Count - 1 To 0 Step -1
-                Roster.Days.Item(TheDate).Shifts.Item(J).Splits.Sort(AddressOf CompareSplitStartTimesAltTwo)
+                Roster.Days.Item(TheDate).Shifts.Item(J).Splits.Sort(AddressOf CompareSplitStartTimes)
                 ClampSplitsToBusinessHours(Roster, TheDate, J, SiteCode, StaffAPI, GarviDex.GetAllDepartmentNames())
                 Dim SkipValidation As Boolean = False
                 KillZeroLengthAndNegativeSplitsAndShiftsAddedForBudgetForDay(Roster.Days.Item(TheDate), SkipValidation, J)

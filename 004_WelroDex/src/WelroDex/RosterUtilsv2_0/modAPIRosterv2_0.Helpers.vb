@@ -43,12 +43,12 @@ Namespace WelroDex.RosterUtilsv2_0
         End Sub
 
         ''' <summary>The actual sales figure, in cents, goes in the record's first slot.</summary>
-        Friend Sub AddItem(ByVal target As Object, ByVal value As Object)
+        Friend Sub SetPrimarySite(ByVal target As Object, ByVal value As Object)
             DirectCast(target, Roster2.RosterRecord).SetPrimarySite(value)
         End Sub
 
         ''' <summary>The rostered minutes go in the slot after the projected sales.</summary>
-        Friend Sub SetItems(ByVal target As Object, ByVal value As Object)
+        Friend Sub SetShiftEnd(ByVal target As Object, ByVal value As Object)
             DirectCast(target, Roster2.RosterRecord).SetShiftEnd(value)
         End Sub
 
@@ -60,11 +60,7 @@ Namespace WelroDex.RosterUtilsv2_0
             Return ex.ToString()
         End Function
 
-        Friend Function CompareSplitStartTimesAltOne(ByVal Split1 As Roster.Split, ByVal Split2 As Roster.Split) As Integer
-            Return DateTime.Compare(Split1.StartTime, Split2.StartTime)
-        End Function
-
-        Friend Function CompareSplitStartTimesAltTwo(ByVal Split1 As Roster.Split, ByVal Split2 As Roster.Split) As Integer
+        Friend Function CompareSplitStartTimes(ByVal Split1 As Roster.Split, ByVal Split2 As Roster.Split) As Integer
             Return DateTime.Compare(Split1.StartTime, Split2.StartTime)
         End Function
 

@@ -37,7 +37,7 @@ Partial Public Module modAPITimesheetv2_0
                 ' The empty department key carries the notes for the whole day. Its sales and
                 ' confirmed flag are still stored under that key.
                 If DeptKey <> "" Then
-                    SetSubmittedValue(OneTimesheet, DayCount, DeptKey, Day.DepartmentInfo.Item(DeptKey).Notes)
+                    SetDepartmentNotes(OneTimesheet, DayCount, DeptKey, Day.DepartmentInfo.Item(DeptKey).Notes)
                 Else
                     OneTimesheet.DayNotes(DayCount) = Day.DepartmentInfo.Item(DeptKey).Notes
                 End If

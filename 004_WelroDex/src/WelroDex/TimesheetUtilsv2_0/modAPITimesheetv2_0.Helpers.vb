@@ -5,7 +5,7 @@ Namespace WelroDex.TimesheetUtilsv2_0
             book.ActualSales(dayIndex, department) = value
         End Sub
 
-        Friend Sub SetSubmittedValue(ByVal book As clSubmitted, ByVal dayIndex As Integer, ByVal department As String, ByVal notes As String)
+        Friend Sub SetDepartmentNotes(ByVal book As clSubmitted, ByVal dayIndex As Integer, ByVal department As String, ByVal notes As String)
             book.DepartmentNotes(dayIndex, department) = notes
         End Sub
 

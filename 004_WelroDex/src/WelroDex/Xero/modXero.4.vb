@@ -65,7 +65,7 @@ Partial Public Module modXero
             Else
 
                 If LastClientId <> ClientId Then
-                    If Not IsFormReady(Form) Then GoTo ExitFailed
+                    If Not EnsureXeroAuthorised(Form) Then GoTo ExitFailed
                     LastClientId = ClientId
                 End If
 
@@ -116,7 +116,7 @@ Partial Public Module modXero
                         End If
 
                         If outError.ToLower().StartsWith(LookupString(289798)) Then
-                            If IsFormReady(Form) Then Continue Do
+                            If EnsureXeroAuthorised(Form) Then Continue Do
                             GoTo ExitFailed
                         End If
 

@@ -112,7 +112,7 @@ Namespace WelroDex.Xero
                                 Return False
                             End If
                         ElseIf outError.ToLower.StartsWith(CStr(StringResources2.StringTable.GetMessageText(289798))) Then
-                            If Not IsFormReady(Form) Then
+                            If Not EnsureXeroAuthorised(Form) Then
                                 If Form IsNot Nothing Then
                                     Form.UseWaitCursor = False
                                     Form.Enabled = True

@@ -1,11 +1,6 @@
 Namespace WelroDex.Xero
 Partial Public Module modXero
 
-    ''' <summary>Re-authorises with Xero before a retry; False when the sign-in did not succeed.</summary>
-    Private Function IsFormReady(ByVal form As Form) As Boolean
-        Return EnsureXeroAuthorised(form)
-    End Function
-
     Private Function IsLoggedInAsEngineer(ByVal access As Object) As Boolean
         Return DirectCast(access, clAccess).IsSystemEngineer
     End Function
