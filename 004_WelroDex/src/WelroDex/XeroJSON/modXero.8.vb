@@ -96,7 +96,7 @@ Namespace WelroDex.XeroJSON
                         Dim NewCalendar As New PayRunCalendarNZ With {.name = GetString(70954), _
                                                                       .calendarType = If(IsWeekly, StringResources2.StringTable.GetMessageText(158660), StringResources2.StringTable.GetMessageText(299088)), _
                                                                       .periodStartDate = JSONUtils.JS_DateStr(StartDate.Date), _
-                                                                      .periodEndDate = FormatDate2(EndDate.Date), _
+                                                                      .periodEndDate = FormatDate(EndDate.Date), _
                                                                       .paymentDate = JSONUtils.JS_DateStr(EndDate.AddDays(1).Date)}
                         'Serialise the class for posting
                         NewCalendarJSON = ObsaTo.Core.JSONSerialiseNonMongo(NewCalendar)
@@ -334,7 +334,7 @@ Namespace WelroDex.XeroJSON
                                 DayHours = Math.Round(mEmps(ej).Map(mp).Hours(d), 4)
                                 If DayHours > 0 Then
                                     TSLine = New TimesheetLinesNZ
-                                    TSLine.date = FormatDate2(StartDate.AddDays(d).Date)
+                                    TSLine.date = FormatDate(StartDate.AddDays(d).Date)
                                     ' Posting one line per day gives one request per day with
                                     ' hours.
                                     TSLine.earningsRateID = mEmps(ej).Map(mp).EarnRate.Split(ControlChars.Tab)(1)
@@ -505,7 +505,7 @@ Namespace WelroDex.XeroJSON
                         EmpTimesheet.TimesheetID = mEmps(ep).ExistingTS
                     End If
                     EmpTimesheet.EmployeeID = mEmps(ep).ExternalPayrollCode
-                    EmpTimesheet.StartDate = FormatDate2(StartDate)
+                    EmpTimesheet.StartDate = FormatDate(StartDate)
                     EmpTimesheet.EndDate = JSONUtils.JS_DateStr(EndDate)
                     ' An empty TimesheetStatus falls back to the default status.
                     EmpTimesheet.Status = If(Mappings.TimesheetStatus = "", GetString(147072), Mappings.TimesheetStatus)

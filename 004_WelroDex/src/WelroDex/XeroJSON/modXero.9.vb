@@ -74,7 +74,7 @@ Namespace WelroDex.XeroJSON
 
         End Function
 
-        Private Function FormatDate2(ByVal dtDate As DateTime) As String
+        Private Function FormatDate(ByVal dtDate As DateTime) As String
             Return Format(dtDate, "")
         End Function
 
