@@ -271,7 +271,7 @@ Namespace WelroDex.MYOB
             oResult = New _SpendMoneyTxnList
             outTransactions = New List(Of _SpendMoneyTxnList.Item)
 
-            strParams = "?$filter=Date ge '" & CStr(Format(StartDate, "yyyy-MM-dd")) & "' and Date le '" & CStr(Format(EndDate, "yyyy-MM-dd")) & "'"
+            strParams = "?$filter=Date ge '" & Format(StartDate, "yyyy-MM-dd") & "' and Date le '" & Format(EndDate, "yyyy-MM-dd") & "'"
             If ExecuteWithFormLock(Form, PayrollFormat, "Banking/SpendMoneyTxn", strParams, False, oResult, outError, False, False) = False Then
                 Return False
             End If

@@ -100,12 +100,12 @@ Namespace WelroDex.MessageBox
                 If owner IsNot Nothing Then
                     Return MessageBoxHost.Show(owner, text)
                 End If
-                Return MessageBoxHost.Show(CStr(text))
+                Return MessageBoxHost.Show(text)
             ElseIf Helpers2.SkinModule.IsSkinReady Then
                 If owner IsNot Nothing Then
                     Return ControlAccessors.Show(owner, text)
                 End If
-                Return ControlAccessors.Show(CStr(text))
+                Return ControlAccessors.Show(text)
             End If
 
             ' Without an owner the unowned overload is called, so the box is shown with no parent
@@ -126,12 +126,12 @@ Namespace WelroDex.MessageBox
                 If owner IsNot Nothing Then
                     Return MessageBoxHost.Show(owner, text, caption)
                 End If
-                Return MessageBoxHost.Show(CStr(text), CStr(caption))
+                Return MessageBoxHost.Show(text, caption)
             ElseIf Helpers2.SkinModule.IsSkinReady Then
                 If owner IsNot Nothing Then
                     Return ControlAccessors.Show(owner, text, caption)
                 End If
-                Return ControlAccessors.Show(CStr(text), CStr(caption))
+                Return ControlAccessors.Show(text, caption)
             End If
 
             If owner IsNot Nothing Then
@@ -150,12 +150,12 @@ Namespace WelroDex.MessageBox
                 If owner IsNot Nothing Then
                     Return MessageBoxHost.Show(owner, text, caption, buttons)
                 End If
-                Return MessageBoxHost.Show(CStr(text), CStr(caption), buttons)
+                Return MessageBoxHost.Show(text, caption, buttons)
             ElseIf Helpers2.SkinModule.IsSkinReady Then
                 If owner IsNot Nothing Then
                     Return ControlAccessors.Show(owner, text, caption, buttons)
                 End If
-                Return ControlAccessors.Show(CStr(text), CStr(caption), buttons)
+                Return ControlAccessors.Show(text, caption, buttons)
             End If
 
             If owner IsNot Nothing Then
@@ -174,12 +174,12 @@ Namespace WelroDex.MessageBox
                 If owner IsNot Nothing Then
                     Return MessageBoxHost.Show(owner, text, caption, buttons, icon)
                 End If
-                Return MessageBoxHost.Show(CStr(text), CStr(caption), buttons, icon)
+                Return MessageBoxHost.Show(text, caption, buttons, icon)
             ElseIf Helpers2.SkinModule.IsSkinReady Then
                 If owner IsNot Nothing Then
                     Return ControlAccessors.Show(owner, text, caption, buttons, icon)
                 End If
-                Return ControlAccessors.Show(CStr(text), CStr(caption), buttons, icon)
+                Return ControlAccessors.Show(text, caption, buttons, icon)
             End If
 
             If owner IsNot Nothing Then
@@ -199,12 +199,12 @@ Namespace WelroDex.MessageBox
                 If owner IsNot Nothing Then
                     Return MessageBoxHost.Show(owner, text, caption, buttons, icon, defaultButton)
                 End If
-                Return MessageBoxHost.Show(CStr(text), CStr(caption), buttons, icon, defaultButton)
+                Return MessageBoxHost.Show(text, caption, buttons, icon, defaultButton)
             ElseIf Helpers2.SkinModule.IsSkinReady Then
                 If owner IsNot Nothing Then
                     Return ControlAccessors.Show(owner, text, caption, buttons, icon, defaultButton)
                 End If
-                Return ControlAccessors.Show(CStr(text), CStr(caption), buttons, icon, defaultButton)
+                Return ControlAccessors.Show(text, caption, buttons, icon, defaultButton)
             End If
 
             If owner IsNot Nothing Then

@@ -96,7 +96,7 @@ Namespace WelroDex.PayGroupUtilsv2_0
                         .AccrueMult = Role.AccrueMult
                         .AllowBook = Role.AllowBook
 
-                        For intCount1 = 0 To CInt(Role.ApplicGroups.Count) - 1
+                        For intCount1 = 0 To Role.ApplicGroups.Count - 1
                             .ApplicGroups.Add(Role.ApplicGroups(intCount1))
                         Next
 
@@ -121,7 +121,7 @@ Namespace WelroDex.PayGroupUtilsv2_0
                         ' The array is sized to the source count. When NADays is empty the bound
                         ' is -1, which gives a zero-length array rather than an error.
                         .NADays = New Boolean(Role.NADays.Count - 1) {}
-                        For intCount1 = 0 To CInt(Role.NADays.Count) - 1
+                        For intCount1 = 0 To Role.NADays.Count - 1
                             .NADays(intCount1) = Role.NADays(intCount1)
                         Next
 
@@ -132,15 +132,15 @@ Namespace WelroDex.PayGroupUtilsv2_0
 
                         ' Each rule list is converted item by item in source order. OTPHRules,
                         ' OTRules, PHRules and Rules each stay in their own list.
-                        For intCount1 = 0 To CInt(Role.OTPHRules.Count) - 1
+                        For intCount1 = 0 To Role.OTPHRules.Count - 1
                             .OTPHRules.Add(ConvertToOldRule(Role.OTPHRules(intCount1)))
                         Next
 
-                        For intCount1 = 0 To CInt(Role.OTRules.Count) - 1
+                        For intCount1 = 0 To Role.OTRules.Count - 1
                             .OTRules.Add(ConvertToOldRule(Role.OTRules(intCount1)))
                         Next
 
-                        For intCount1 = 0 To CInt(Role.PHRules.Count) - 1
+                        For intCount1 = 0 To Role.PHRules.Count - 1
                             .PHRules.Add(ConvertToOldRule(Role.PHRules(intCount1)))
                         Next
 
@@ -148,7 +148,7 @@ Namespace WelroDex.PayGroupUtilsv2_0
                         ' the source RoleOpt values.
                         .RoleOpt = CType(Role.RoleOpt, modEnums.enmRoleOptions)
 
-                        For intCount1 = 0 To CInt(Role.Rules.Count) - 1
+                        For intCount1 = 0 To Role.Rules.Count - 1
                             .Rules.Add(ConvertToOldRule(Role.Rules(intCount1)))
                         Next
 

@@ -216,15 +216,15 @@ Namespace WelroDex.RosterUtilsv2_0
         End Function
 
         Friend Sub SetDepartment(ByVal target As Object, ByVal value As Object)
-            DirectCast(target, Roster2.RosterRecord).Department = DirectCast(value, Object)
+            DirectCast(target, Roster2.RosterRecord).Department = value
         End Sub
 
         Friend Sub SetRosterDate(ByVal target As Object, ByVal value As Object)
-            DirectCast(target, Roster2.RosterRecord).RosterDate = DirectCast(value, Object)
+            DirectCast(target, Roster2.RosterRecord).RosterDate = value
         End Sub
 
         Friend Sub SetSiteCode(ByVal target As Object, ByVal value As Object)
-            DirectCast(target, Roster2.RosterRecord).SiteCode = DirectCast(value, Object)
+            DirectCast(target, Roster2.RosterRecord).SiteCode = value
         End Sub
 
         Friend Function GetSplitCount(ByVal target As Object) As Integer
