@@ -73,8 +73,7 @@ Public Module modDramerexFileStore
         ' methods
         Function ConvertFileToBase64(fileName As String) As String
             Dim fileData() As Byte = File.ReadAllBytes(fileName)
-            Dim base64String As String = Convert.ToBase64String(fileData)
-            Return base64String
+            Return Convert.ToBase64String(fileData)
         End Function
         Public Sub New(ByVal SiteCode As String, ByVal VirtualPathForStorage As String)
             Me.FileStoreSiteCode = SiteCode

@@ -967,8 +967,7 @@ RetryRequest:
             If ex.Response IsNot Nothing Then
                 Using errorStream As Stream = ex.Response.GetResponseStream()
                     Using errorReader As New StreamReader(errorStream)
-                        Dim res_stri As String = errorReader.ReadToEnd()
-                        strError = res_stri
+                        strError = errorReader.ReadToEnd()
                     End Using
                 End Using
             Else

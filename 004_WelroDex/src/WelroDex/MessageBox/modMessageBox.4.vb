@@ -34,8 +34,7 @@ Namespace WelroDex.MessageBox
                 ''' exactly.
                 ''' </summary>
                 Private Sub HandleFormKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-                    Dim keyPressed As Keys = e.KeyCode
-                    Select Case keyPressed
+                    Select Case e.KeyCode
                         Case Keys.C
                             ActivateButtonByText(Global.StringTable.StringTable.GetMessageText(35348))
                         Case Keys.Y

@@ -344,8 +344,7 @@ Namespace WelroDex.PushNotifications
 
             Dim base64UrlSignature = Base64UrlEncode(signature)
 
-            Dim jwtGoogleToken = $"{base64UrlJwtHeader}.{base64UrlJwtPayload}.{base64UrlSignature}"
-            Return jwtGoogleToken
+            Return $"{base64UrlJwtHeader}.{base64UrlJwtPayload}.{base64UrlSignature}"
         End Function
 
         Private Function Base64UrlEncode(bytes As Byte()) As String

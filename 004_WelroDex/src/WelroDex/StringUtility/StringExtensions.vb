@@ -75,8 +75,7 @@ Public Module StringExtensions
         Item = Regex.Replace(Item, "<.*?>", "")
         Item = Regex.Replace(Item, "\[/b\]", "")
         Item = Item.Replace("[b]", "")
-        Dim sItem As String = Item.Trim()
-        Return sItem
+        Return Item.Trim()
 
     End Function
     ''' <summary>

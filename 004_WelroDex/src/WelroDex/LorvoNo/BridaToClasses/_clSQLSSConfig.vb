@@ -49,8 +49,7 @@ Partial Public Class _clSQLSSConfig
             If value.Password = "" Then
                 Stop
             End If
-            Dim credentialsJson As String = JSON_Serialise(value)
-            Me._DD_Credentials = credentialsJson
+            Me._DD_Credentials = JSON_Serialise(value)
         End Set
     End Property
 
@@ -65,8 +64,7 @@ Partial Public Class _clSQLSSConfig
             End If
         End Get
         Set(ByVal value As clAutoBreak)
-            Dim AutoBreakJson As String = JSON_Serialise(value)
-            myAutoBreak = AutoBreakJson
+            myAutoBreak = JSON_Serialise(value)
         End Set
     End Property
 
@@ -77,8 +75,7 @@ Partial Public Class _clSQLSSConfig
             Return JSON_Deserialise(Of AuthTokenInfo)(Me.myAuthToken)
         End Get
         Set(ByVal value As AuthTokenInfo)
-            Dim AuthTokenJson As String = JSON_Serialise(value)
-            Me.myAuthToken = AuthTokenJson
+            Me.myAuthToken = JSON_Serialise(value)
         End Set
     End Property
 
@@ -91,8 +88,7 @@ Partial Public Class _clSQLSSConfig
             End If
         End Get
         Set(value As clSimpleSalonRosterRoleMappings)
-            Dim rosterroleMappingsJson As String = JSON_Serialise(value)
-            Me.myRosterRoleMappings = rosterroleMappingsJson
+            Me.myRosterRoleMappings = JSON_Serialise(value)
         End Set
     End Property
 
