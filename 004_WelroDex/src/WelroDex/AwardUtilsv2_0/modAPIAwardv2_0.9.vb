@@ -146,9 +146,9 @@ Namespace WelroDex.AwardUtilsv2_0
                 ' Weekday returns 1 for Sunday and 7 for Saturday.
                 If InOT AndAlso Allocation.PH.Use Then
                     Rule = New DayAllocationState(Allocation.PH)
-                ElseIf Weekday(WeekCommencingDate.AddDays(DayNumber), FirstDayOfWeek.Sunday) = 7 AndAlso Allocation.Sat.Use Then
+                ElseIf Weekday(WeekCommencingDate.AddDays(DayNumber), FirstDayOfWeek.Sunday) = vbSaturday AndAlso Allocation.Sat.Use Then
                     Rule = New DayAllocationState(Allocation.Sat)
-                ElseIf Weekday(WeekCommencingDate.AddDays(DayNumber), FirstDayOfWeek.Sunday) = 1 AndAlso Allocation.Sun.Use Then
+                ElseIf Weekday(WeekCommencingDate.AddDays(DayNumber), FirstDayOfWeek.Sunday) = vbSunday AndAlso Allocation.Sun.Use Then
                     Rule = New DayAllocationState(Allocation.Sun)
                 Else
                     ' Only the standard rule carries the PerPay and PerWeek settings.

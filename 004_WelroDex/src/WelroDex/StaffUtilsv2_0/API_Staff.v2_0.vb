@@ -51,7 +51,7 @@ Partial Public Module modAPIStaffv2_0
                     For d As Integer = 0 To Timesheets.Count - 1
 
                         ' CRLF goes only between dates, so an empty list yields an empty string.
-                        GetTimesheetStartDatesString = GetTimesheetStartDatesString & If(GetTimesheetStartDatesString = "", "", ChrW(13) & ChrW(10)) & Format(Timesheets(d).StartDate, LANG_DATE_FORMAT)
+                        GetTimesheetStartDatesString = GetTimesheetStartDatesString & If(GetTimesheetStartDatesString = "", "", vbCrLf) & Format(Timesheets(d).StartDate, LANG_DATE_FORMAT)
 
                     Next
                 End Get
@@ -62,7 +62,7 @@ Partial Public Module modAPIStaffv2_0
                     Paysheets.Sort(Function(x, y) x.StartDate.CompareTo(y.StartDate))
                     For d As Integer = 0 To Paysheets.Count - 1
 
-                        GetPaysheetStartDatesString = GetPaysheetStartDatesString & If(GetPaysheetStartDatesString = "", "", ChrW(13) & ChrW(10)) & Format(Paysheets(d).StartDate, LANG_DATE_FORMAT)
+                        GetPaysheetStartDatesString = GetPaysheetStartDatesString & If(GetPaysheetStartDatesString = "", "", vbCrLf) & Format(Paysheets(d).StartDate, LANG_DATE_FORMAT)
 
                     Next
                 End Get

@@ -192,7 +192,7 @@ Partial Public Module modAPITimesheetv2_0
             For i As Integer = 0 To ProcessResult.Errors.Count - 1
                 ' Errors are joined with a carriage return only, placed between entries and not
                 ' before the first.
-                msg &= If(msg = "", "", Chr(13)) & ProcessResult.Errors(i)
+                msg &= If(msg = "", "", vbCr) & ProcessResult.Errors(i)
             Next
             modMessageBox.Show(Form, msg, My.Application.Info.AssemblyName)
         End If

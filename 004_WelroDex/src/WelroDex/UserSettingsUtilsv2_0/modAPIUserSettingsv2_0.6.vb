@@ -126,9 +126,9 @@ Namespace WelroDex.UserSettingsUtilsv2_0
                 If retval.Values.Count > 0 Then
                     Dim warnings As String = ""
                     For i As Integer = 0 To retval.Values.Count - 1
-                        ' Chr(13) goes only between items. For example, warnings "A" and "B" give
-                        ' "A" & Chr(13) & "B", with no leading or trailing separator.
-                        warnings &= If(warnings = "", "", Chr(13)) & retval.Values(i)
+                        ' vbCr goes only between items. For example, warnings "A" and "B" give
+                        ' "A" & vbCr & "B", with no leading or trailing separator.
+                        warnings &= If(warnings = "", "", vbCr) & retval.Values(i)
                     Next
                     WelroDex.MessageBox.modMessageBox.Show(Form, warnings, My.Application.Info.AssemblyName)
                 End If
@@ -178,7 +178,7 @@ Namespace WelroDex.UserSettingsUtilsv2_0
                 If cslArgs.Notes.Count > 0 Then
                     Dim warnings As String = ""
                     For i As Integer = 0 To cslArgs.Notes.Count - 1
-                        warnings &= If(warnings = "", "", Chr(13)) & cslArgs.Notes(i)
+                        warnings &= If(warnings = "", "", vbCr) & cslArgs.Notes(i)
                     Next
                     ' Warnings never make the call fail. True is returned whether they are shown
                     ' or suppressed.
