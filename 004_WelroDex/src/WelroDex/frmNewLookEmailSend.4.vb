@@ -50,7 +50,7 @@ Partial Public Class frmNewLookEmailSend
 
         If _comodFiles.Depts.Use Then
             If GetRestrictDepartments(_comodFiles.Access) AndAlso Not CanAccessAllDepartments(_comodFiles.Access) Then
-                Dim a = _comodFiles.Access.Users(GetLoggedInUserIndex2(_comodFiles.Access)).AccessibleDepartments
+                Dim a = _comodFiles.Access.Users(GetLoggedInUserIndex(_comodFiles.Access)).AccessibleDepartments
             Else
                 _comodFiles.Depts.GetAllDepartmentNames()
             End If

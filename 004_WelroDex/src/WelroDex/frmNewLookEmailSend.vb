@@ -80,7 +80,7 @@ Partial Public Class frmNewLookEmailSend
         Return DirectCast(target, frmNewLookEmailSend).cboDepartments
     End Function
 
-    Friend Shared Function GetLoggedInUserIndex2(ByVal target As Object) As Integer
+    Friend Shared Function GetLoggedInUserIndex(ByVal target As Object) As Integer
         Return DirectCast(target, clAccess).LoggedInUserIndex
     End Function
 

@@ -40,7 +40,7 @@ Partial Class frmNewLookImportStaff_API
         SetPreviousButton(Me, control1)
         SetPreviousStepButton(Me, control2)
 
-        control1 = GetCancelWizardButton2(Me)
+        control1 = GetCancelWizardButton(Me)
         control2 = GetCancelButton(Me)
         Global.AppSettings.ControlHelpers.ReplaceControl(control1, control2)
         SetCancelButton(Me, control2)
@@ -52,19 +52,19 @@ Partial Class frmNewLookImportStaff_API
         SetMainPanel(Me, control1)
         SetWizardOnePanel(Me, control2)
 
-        control1 = GetPanel110(Me)
+        control1 = GetPanel1(Me)
         control2 = GetMatchPanel(Me)
         Global.AppSettings.ControlHelpers.ReplaceControl(control1, control2)
         nlpnlMatch = control2
         Panel1 = control1
 
-        control2 = GetWizardTwoPanel2(Me)
+        control2 = GetWizardTwoPanel(Me)
         control1 = GetMappingsPanel(Me)
         Global.AppSettings.ControlHelpers.ReplaceControl(control2, control1)
         SetMappingsPanel(Me, control1)
         pnlWizardTwo = control2
 
-        control1 = GetWizardThreePanel2(Me)
+        control1 = GetWizardThreePanel(Me)
         control2 = nlpnlImport
         Global.AppSettings.ControlHelpers.ReplaceControl(control1, control2)
         SetImportPanel(Me, control2)
@@ -88,7 +88,7 @@ Partial Class frmNewLookImportStaff_API
         SetCommaRadio(Me, control1)
         SetCommaDelimitationRadio(Me, control2)
 
-        control1 = GetSemicolonDelimitationRadio2(Me)
+        control1 = GetSemicolonDelimitationRadio(Me)
         control2 = nlraSemi
         Global.AppSettings.ControlHelpers.ReplaceControl(control1, control2)
         SetSemicolonRadio(Me, control2)
@@ -106,7 +106,7 @@ Partial Class frmNewLookImportStaff_API
         SetOtherRadio(Me, control2)
         SetOtherDelimitationRadio(Me, control1)
 
-        control2 = GetFileToImportTextBox2(Me)
+        control2 = GetFileToImportTextBox(Me)
         control1 = GetLocationTextBox(Me)
         Global.AppSettings.ControlHelpers.ReplaceControl(control2, control1)
         nltxtLocation = control1
@@ -130,7 +130,7 @@ Partial Class frmNewLookImportStaff_API
         SetPayrollCodeRadio(Me, control2)
         SetPayrollCodeDelimitationRadio(Me, control1)
 
-        control2 = GetNamesRadio2(Me)
+        control2 = GetNamesRadio(Me)
         control1 = nlraName
         Global.AppSettings.ControlHelpers.ReplaceControl(control2, control1)
         nlraName = control1
@@ -138,7 +138,7 @@ Partial Class frmNewLookImportStaff_API
 
         ' The grids are not swapped with ReplaceControl. The classic grid's settings are copied
         ' onto the restyled grid, and the classic grid is then stored back unchanged.
-        oldGrid = GetUnconvertedDataGrid2(Me)
+        oldGrid = GetUnconvertedDataGrid(Me)
         newGrid = GetMappingGrid(Me)
         Global.AppSettings.ControlHelpers.CopyUctGridSettings(oldGrid, newGrid, True)
         SetMappingGrid(Me, newGrid)
@@ -219,7 +219,7 @@ Partial Class frmNewLookImportStaff_API
         nlGridConverted = newGrid
         UctGridConvertedData = oldGrid
 
-        control1 = GetCheckUncheckAllCheckBox2(Me)
+        control1 = GetCheckUncheckAllCheckBox(Me)
         control2 = GetCheckAllCheckBox(Me)
         Global.AppSettings.ControlHelpers.ReplaceControl(control1, control2)
         SetCheckAllCheckBox(Me, control2)

@@ -1074,7 +1074,7 @@ Partial Class frmNewLookImportStaff_API
         'NewLabel1
         '
         Me.NewLabel1.AutoSize = True
-        Me.NewLabel1.BackColor = GetBlueColor2()
+        Me.NewLabel1.BackColor = GetBlueColor()
         Me.NewLabel1.Font = New System.Drawing.Font(CStr(ResolveFormattedValue(35298)), 9.749999!, System.Drawing.FontStyle.Bold)
         Me.NewLabel1.ForeColor = System.Drawing.Color.White
         Me.NewLabel1.Location = New System.Drawing.Point(11, 492)

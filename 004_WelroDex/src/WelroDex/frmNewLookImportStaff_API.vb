@@ -109,7 +109,7 @@ Partial Class frmNewLookImportStaff_API
         Return DirectCast(target, frmNewLookImportStaff_API).nbtCancel
     End Function
 
-    Friend Shared Function GetCancelWizardButton2(ByVal target As Object) As Object
+    Friend Shared Function GetCancelWizardButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).CancelWizardButton
     End Function
 
@@ -121,7 +121,7 @@ Partial Class frmNewLookImportStaff_API
         Return DirectCast(target, frmNewLookImportStaff_API).nlchkCheckAll
     End Function
 
-    Friend Shared Function GetCheckUncheckAllCheckBox2(ByVal target As Object) As Object
+    Friend Shared Function GetCheckUncheckAllCheckBox(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).CheckUncheckAllCheckBox
     End Function
 
@@ -153,7 +153,7 @@ Partial Class frmNewLookImportStaff_API
         Return DirectCast(target, frmNewLookImportStaff_API).btnFileToImportBrowse
     End Function
 
-    Friend Shared Function GetFileToImportTextBox2(ByVal target As Object) As Object
+    Friend Shared Function GetFileToImportTextBox(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).FileToImportTextBox
     End Function
 
@@ -197,7 +197,7 @@ Partial Class frmNewLookImportStaff_API
         Return DirectCast(target, frmNewLookImportStaff_API).nudMobileMappings
     End Function
 
-    Friend Shared Function GetNamesRadio2(ByVal target As Object) As Object
+    Friend Shared Function GetNamesRadio(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).NamesRadio
     End Function
 
@@ -225,7 +225,7 @@ Partial Class frmNewLookImportStaff_API
         Return DirectCast(target, frmNewLookImportStaff_API).chkSelBlue
     End Function
 
-    Friend Shared Function GetSemicolonDelimitationRadio2(ByVal target As Object) As Object
+    Friend Shared Function GetSemicolonDelimitationRadio(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).SemicolonDelimitationRadio
     End Function
 
@@ -253,15 +253,15 @@ Partial Class frmNewLookImportStaff_API
         Return DirectCast(target, frmNewLookImportStaff_API).nlraTabs
     End Function
 
-    Friend Shared Function GetUnconvertedDataGrid2(ByVal target As Object) As Object
+    Friend Shared Function GetUnconvertedDataGrid(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).UnconvertedDataGrid
     End Function
 
-    Friend Shared Function GetWizardThreePanel2(ByVal target As Object) As Object
+    Friend Shared Function GetWizardThreePanel(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).WizardThreePanel
     End Function
 
-    Friend Shared Function GetWizardTwoPanel2(ByVal target As Object) As Object
+    Friend Shared Function GetWizardTwoPanel(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).WizardTwoPanel
     End Function
 
@@ -481,11 +481,11 @@ Partial Class frmNewLookImportStaff_API
         DirectCast(target, NewTitleBar).TitleVisible = value
     End Sub
 
-    Friend Shared Function GetBlueColor2() As Color
+    Friend Shared Function GetBlueColor() As Color
         Return Color.Blue
     End Function
 
-    Friend Shared Function GetPanel110(ByVal target As Object) As Object
+    Friend Shared Function GetPanel1(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookImportStaff_API).Panel1
     End Function
 

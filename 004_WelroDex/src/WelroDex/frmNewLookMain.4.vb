@@ -118,7 +118,7 @@ Partial Public Class frmNewLookMain
 
         nb = GetClockTimesLine(Me)
         StyleButton(nb)
-        SetClockTimesButton2(Me, nb)
+        SetClockTimesButton(Me, nb)
 
         GetTitleLabel(Me).ForeColor = modNewLookColours.REBRAND_FG
         SetControlBackColour(GetTitleLabel(Me), modNewLookColours.REBRAND_BG)

@@ -291,7 +291,7 @@ Partial Public Class frmNewLookMain
         DirectCast(target, CheckBox).Checked = value
     End Sub
 
-    Friend Shared Sub SetClockTimesButton2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetClockTimesButton(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmNewLookMain).nlbClockTimes = DirectCast(value, NewLineButton)
     End Sub
 
@@ -320,7 +320,7 @@ Partial Public Class frmNewLookMain
     End Sub
 
     Friend Shared Sub SetMenuTag(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, Windows.Forms.Menu).Tag = DirectCast(value, Object)
+        DirectCast(target, Windows.Forms.Menu).Tag = value
     End Sub
 
     Friend Shared Sub SetPayrollButton(ByVal target As Object, ByVal value As Object)

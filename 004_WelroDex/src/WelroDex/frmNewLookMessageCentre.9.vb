@@ -65,8 +65,8 @@ Partial Public Class frmNewLookMessageCentre
 
         For Each row As C1.Win.C1FlexGrid.Row In Global.GridRowUtilities.GridRowHelper.FindRowsWithColumnFlag(nlGrdStaff, CStr(GetStringResource(320574)), True)
 
-            ToEmailAddr = CStr(GetRowValue2(row, GetStringResource(101256)))
-            sValue = CStr(GetRowValue2(row, GetStringResource(25410)))
+            ToEmailAddr = CStr(GetRowValue(row, GetStringResource(101256)))
+            sValue = CStr(GetRowValue(row, GetStringResource(25410)))
 
             Dim messageBody As String = CStr(GetTextBoxText(GetMessageBodyTextBox(Me))).Replace(CStr(GetStringResource(4824)), Global.StringTable.StringTable.GetMessageText(12504)).Replace(CStr(GetStringResource(12150)), Global.StringTable.StringTable.GetMessageText(12504)).Replace(CStr(GetStringResource(30332)), Global.StringTable.StringTable.GetMessageText(12504))
             Dim rowEmail As EmailMessage = Nothing

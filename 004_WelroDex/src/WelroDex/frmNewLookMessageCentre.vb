@@ -346,7 +346,7 @@ Partial Public Class frmNewLookMessageCentre
         Return DirectCast(fileInfo, System.IO.FileInfo).Length
     End Function
 
-    Friend Shared Function GetRowValue2(ByVal row As Object, ByVal columnName As Object) As Object
+    Friend Shared Function GetRowValue(ByVal row As Object, ByVal columnName As Object) As Object
         Return DirectCast(row, C1.Win.C1FlexGrid.Row)(CStr(columnName))
     End Function
 

@@ -130,7 +130,7 @@ Partial Public Class frmNewLookSettingsLeave
         CType(target, IDisposable).Dispose()
     End Sub
 
-    Friend Shared Function GetInstance46() As frmNewLookSettingsLeave
+    Friend Shared Function GetInstance() As frmNewLookSettingsLeave
         Return Instance
     End Function
 

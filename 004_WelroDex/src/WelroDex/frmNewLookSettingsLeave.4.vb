@@ -204,11 +204,11 @@ Partial Class frmNewLookSettingsLeave
         Return DirectCast(a, frmNewLookSettingsLeave).ncoShowOnCal
     End Function
 
-    Friend Shared Sub SetGroupCheckHideContainer2(a As Object, value As Boolean)
+    Friend Shared Sub SetGroupCheckHideContainer(a As Object, value As Boolean)
         DirectCast(a, NewGroupCheck).HideContainer = value
     End Sub
 
-    Friend Shared Sub SetGroupCheckText4(a As Object, b As Object)
+    Friend Shared Sub SetGroupCheckText(a As Object, b As Object)
         DirectCast(a, uctGroupCheck).Text = DirectCast(b, String)
     End Sub
 
@@ -219,7 +219,7 @@ Partial Class frmNewLookSettingsLeave
     ''' <summary>
     ''' With DropDownList, only items in the list can be selected and the text cannot be typed.
     ''' </summary>
-    Friend Shared Sub SetComboDropDownStyle8(a As Object, b As System.Windows.Forms.ComboBoxStyle)
+    Friend Shared Sub SetComboDropDownStyle(a As Object, b As System.Windows.Forms.ComboBoxStyle)
         DirectCast(a, System.Windows.Forms.ComboBox).DropDownStyle = b
     End Sub
 
@@ -238,7 +238,7 @@ Partial Class frmNewLookSettingsLeave
     ''' <summary>
     ''' Pair this with AddComboItems, which expects this collection as its target.
     ''' </summary>
-    Friend Shared Function GetComboItems4(a As Object) As Object
+    Friend Shared Function GetComboItems(a As Object) As Object
         Return DirectCast(a, System.Windows.Forms.ComboBox).Items
     End Function
 
@@ -266,7 +266,7 @@ Partial Class frmNewLookSettingsLeave
     ''' The string is handed to the grid as it stands and is not checked here. A malformed string
     ''' fails inside the grid, not at this cast.
     ''' </summary>
-    Friend Shared Sub SetGridColumnInfo3(a As Object, b As Object)
+    Friend Shared Sub SetGridColumnInfo(a As Object, b As Object)
         DirectCast(a, C1.Win.C1FlexGrid.C1FlexGridBase).ColumnInfo = DirectCast(b, String)
     End Sub
 
@@ -308,7 +308,7 @@ Partial Class frmNewLookSettingsLeave
         DirectCast(a, C1.Win.C1FlexGrid.GridTree).LineStyle = b
     End Sub
 
-    Friend Shared Function GetLabel69(a As Object) As Object
+    Friend Shared Function GetLabel6(a As Object) As Object
         Return DirectCast(a, frmNewLookSettingsLeave).Label6
     End Function
 
@@ -444,7 +444,7 @@ Partial Class frmNewLookSettingsLeave
         Return DirectCast(a, frmNewLookSettingsLeave).ncmbWeekendActions
     End Function
 
-    Friend Shared Function GetApprovalActionsGrid2(a As Object) As Object
+    Friend Shared Function GetApprovalActionsGrid(a As Object) As Object
         Return DirectCast(a, frmNewLookSettingsLeave).nlgrdApprovalActions
     End Function
 
@@ -453,7 +453,7 @@ Partial Class frmNewLookSettingsLeave
     ''' Indeterminate leaves Checked True, while setting Checked False afterwards turns CheckState
     ''' to Unchecked.
     ''' </summary>
-    Friend Shared Sub SetCheckBoxChecked13(a As Object, b As Boolean)
+    Friend Shared Sub SetCheckBoxChecked(a As Object, b As Boolean)
         DirectCast(a, System.Windows.Forms.CheckBox).Checked = b
     End Sub
 
@@ -490,7 +490,7 @@ Partial Class frmNewLookSettingsLeave
     End Sub
 
     ''' <summary>
-    ''' The target is the ObjectCollection returned by GetComboItems4, not the combo itself. Array
+    ''' The target is the ObjectCollection returned by GetComboItems, not the combo itself. Array
     ''' covariance lets a String() pass the cast to Object(), while a List or other collection
     ''' throws InvalidCastException.
     ''' </summary>

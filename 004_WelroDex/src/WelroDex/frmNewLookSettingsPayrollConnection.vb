@@ -46,7 +46,7 @@ Namespace WelroDex
             oControl1 = CType(GetMyobEmailLabel3(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlbMyMYOBEmail = DirectCast(oControl1, NewLabel)
-            SetMyobEmailLabel2(Me, DirectCast(oControl2, Label))
+            SetMyobEmailLabel(Me, DirectCast(oControl2, Label))
 
             oControl1 = CType(GetMyobEmailText(Me), Control)
             oControl2 = ntbMyMYOBEmail
@@ -55,7 +55,7 @@ Namespace WelroDex
             SetMyobEmailText(Me, DirectCast(oControl1, TextBox))
 
             oControl2 = lblMyMYOBPassword
-            oControl1 = CType(GetMyobPasswordLabel2(Me), Control)
+            oControl1 = CType(GetMyobPasswordLabel(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetMyobPasswordLabel(Me, DirectCast(oControl1, NewLabel))
             lblMyMYOBPassword = DirectCast(oControl2, Label)
@@ -67,7 +67,7 @@ Namespace WelroDex
             SetMyobPasswordText(Me, DirectCast(oControl1, TextBox))
 
             oControl2 = lblUserId
-            oControl1 = CType(GetUserIdLabel2(Me), Control)
+            oControl1 = CType(GetUserIdLabel(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetUserIdLabel(Me, DirectCast(oControl1, NewLabel))
             lblUserId = DirectCast(oControl2, Label)
@@ -108,7 +108,7 @@ Namespace WelroDex
             nckPromptForCredentials = DirectCast(oControl1, NewCheckBox)
             chkPrompt = DirectCast(oControl2, CheckBox)
 
-            oControl1 = CType(GetXeroManualCheck2(Me), Control)
+            oControl1 = CType(GetXeroManualCheck(Me), Control)
             oControl2 = CType(GetManualAuthCheck(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nckManualAuth = DirectCast(oControl2, NewGroupCheck)
@@ -120,7 +120,7 @@ Namespace WelroDex
             nlchkFullManualAuth = DirectCast(oControl1, NewCheckBox)
             chkXeroFullManual = DirectCast(oControl2, CheckBox)
 
-            oControl1 = CType(GetMyobCheck2(Me), Control)
+            oControl1 = CType(GetMyobCheck(Me), Control)
             oControl2 = CType(GetPlusRadio(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetPlusRadio(Me, DirectCast(oControl2, NewRadioButton))
@@ -136,7 +136,7 @@ Namespace WelroDex
             oControl2 = CType(GetEnterpriseRadio3(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nraEnterprise = DirectCast(oControl2, NewRadioButton)
-            SetEnterpriseRadio3(Me, DirectCast(oControl1, RadioButton))
+            SetEnterpriseRadio(Me, DirectCast(oControl1, RadioButton))
 
             oControl2 = lblConnect
             oControl1 = nlbConnectType
@@ -144,11 +144,11 @@ Namespace WelroDex
             nlbConnectType = DirectCast(oControl1, NewLabel)
             lblConnect = DirectCast(oControl2, Label)
 
-            oControl1 = CType(GetConnectCombo2(Me), Control)
+            oControl1 = CType(GetConnectCombo(Me), Control)
             oControl2 = CType(GetConnectTypeCombo(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetConnectTypeCombo(Me, DirectCast(oControl2, NewCombo))
-            SetConnectCombo2(Me, DirectCast(oControl1, ComboBox))
+            SetConnectCombo(Me, DirectCast(oControl1, ComboBox))
 
             oControl2 = CType(GetDriverLabel2(Me), Control)
             oControl1 = nlbDriver
@@ -165,7 +165,7 @@ Namespace WelroDex
             oControl2 = CType(GetRegFixButton2(Me), Control)
             oControl1 = CType(GetRegFixButton3(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
-            SetRegFixButton2(Me, DirectCast(oControl1, NewButton))
+            SetRegFixButton(Me, DirectCast(oControl1, NewButton))
             btnRegFix = DirectCast(oControl2, Button)
 
             ' List views and numeric up-downs are not passed through ReplaceControl. Their
@@ -178,24 +178,24 @@ Namespace WelroDex
             lvwFiles = lvwOld
 
             oControl1 = btnEdit
-            oControl2 = CType(GetEditButton5(Me), Control)
+            oControl2 = CType(GetEditButton(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nbtEdit = DirectCast(oControl2, NewButton)
-            SetEditButton2(Me, DirectCast(oControl1, Button))
+            SetEditButton(Me, DirectCast(oControl1, Button))
 
-            oControl2 = CType(GetXeroIndividuallyCheck2(Me), Control)
+            oControl2 = CType(GetXeroIndividuallyCheck(Me), Control)
             oControl1 = CType(GetProcessOneAtATime(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             SetProcessOneAtATimeCheck(Me, DirectCast(oControl1, NewCheckBox))
             chkXeroIndividually = DirectCast(oControl2, CheckBox)
 
             oControl1 = CType(GetAllocStartPeriodCheckBox(Me), Control)
-            oControl2 = CType(GetAllocStartPeriodCheck2(Me), Control)
+            oControl2 = CType(GetAllocStartPeriodCheck(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nckAllocStartPeriod = DirectCast(oControl2, NewCheckBox)
             SetAllocMyobStartPeriodCheck(Me, DirectCast(oControl1, CheckBox))
 
-            oControl2 = CType(GetTimesheetStatusLabel2(Me), Control)
+            oControl2 = CType(GetTimesheetStatusLabel(Me), Control)
             oControl1 = CType(GetMarkAsLabel(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             nlbMarkAs = DirectCast(oControl1, NewLabel)
@@ -229,7 +229,7 @@ Namespace WelroDex
             oControl2 = CType(GetByDeptOption(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             SetByDeptRadio(Me, DirectCast(oControl2, NewRadioButton))
-            SetByDepartmentRadio2(Me, DirectCast(oControl1, RadioButton))
+            SetByDepartmentRadio(Me, DirectCast(oControl1, RadioButton))
 
             oControl2 = CType(GetByRoleRadioButton(Me), Control)
             oControl1 = CType(GetByRoleOption(Me), Control)
@@ -241,7 +241,7 @@ Namespace WelroDex
             oControl2 = nraUpdateRates
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nraUpdateRates = DirectCast(oControl2, NewGroupOption)
-            SetUpdateHourlyOption2(Me, DirectCast(oControl1, uctGroupOption))
+            SetUpdateHourlyOption(Me, DirectCast(oControl1, uctGroupOption))
 
             oControl2 = CType(GetHourlyOnlyRadio(Me), Control)
             oControl1 = nraCheckRates
@@ -291,7 +291,7 @@ Namespace WelroDex
             oControl2 = nbtUnlinkAPI
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
             nbtUnlinkAPI = DirectCast(oControl2, NewButton)
-            SetUnlinkApiButton3(Me, DirectCast(oControl1, Button))
+            SetUnlinkApiButton(Me, DirectCast(oControl1, Button))
 
             oControl2 = CType(GetTimesheetColOrderButton2(Me), Control)
             oControl1 = nbtColumnOrder
@@ -300,13 +300,13 @@ Namespace WelroDex
             SetTimesheetColOrderButton(Me, DirectCast(oControl2, Button))
 
             oControl1 = CType(GetDepartmentCheckBox(Me), Control)
-            oControl2 = CType(GetByDepartmentCheck2(Me), Control)
+            oControl2 = CType(GetByDepartmentCheck(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
-            SetByDepartmentCheck2(Me, DirectCast(oControl2, NewCheckBox))
+            SetByDepartmentCheck(Me, DirectCast(oControl2, NewCheckBox))
             chkByDepartment = DirectCast(oControl1, CheckBox)
 
             oControl2 = CType(GetByRoleCheckBox(Me), Control)
-            oControl1 = CType(GetByRoleCheck2(Me), Control)
+            oControl1 = CType(GetByRoleCheck(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl2, oControl1)
             ncklByRole = DirectCast(oControl1, NewCheckBox)
             SetByRoleCheckBox(Me, DirectCast(oControl2, CheckBox))
@@ -326,7 +326,7 @@ Namespace WelroDex
             oControl1 = CType(GetCancelButton31(Me), Control)
             oControl2 = CType(GetCancelButton2(Me), Control)
             AppSettings.ControlHelpers.ReplaceControl(oControl1, oControl2)
-            SetCancelButton16(Me, DirectCast(oControl2, NewButton))
+            SetCancelButton(Me, DirectCast(oControl2, NewButton))
             SetFormCancelButton(Me, DirectCast(oControl1, Button))
 
             oControl2 = CType(GetEnableServiceItemsCheck3(Me), Control)
@@ -730,11 +730,11 @@ Namespace WelroDex
             If PayrollFormat = modEnums.enmPayrollFormat.MYOB Then
                 nlbUserID.Parent = CType(GetCredentialsPanel(Me), Control)
                 CType(GetUserIdTextBox(Me), Control).Parent = nlpMYOBLegacy
-                CType(GetUserIdLabel2(Me), Control).SetBounds(CType(GetDriverLabel3(Me), Control).Left, CType(GetDriverLabel3(Me), Control).Top + 79, 0, 0, BoundsSpecified.Location)
+                CType(GetUserIdLabel(Me), Control).SetBounds(CType(GetDriverLabel3(Me), Control).Left, CType(GetDriverLabel3(Me), Control).Top + 79, 0, 0, BoundsSpecified.Location)
                 CType(GetUserIdTextBox(Me), Control).SetBounds(ncoDriver.Left, ncoDriver.Top + 79, 0, 0, BoundsSpecified.Location)
                 nlbPassword.Parent = CType(GetCredentialsPanel(Me), Control)
                 CType(GetPasswordTextBox(Me), Control).Parent = nlpMYOBLegacy
-                nlbPassword.SetBounds(CType(GetUserIdLabel2(Me), Control).Left, nlbUserID.Top + 79, 0, 0, BoundsSpecified.Location)
+                nlbPassword.SetBounds(CType(GetUserIdLabel(Me), Control).Left, nlbUserID.Top + 79, 0, 0, BoundsSpecified.Location)
                 CType(GetPasswordTextBox(Me), Control).SetBounds(CType(GetUserIdTextBox(Me), Control).Left, ntbUserID.Top + 79, 0, 0, BoundsSpecified.Location)
                 ntbPassword.TabIndex = 11
             End If
@@ -747,17 +747,17 @@ Namespace WelroDex
                 Case modEnums.enmPayrollFormat.ADP_PAYFORCE
                     SetButtonText52(nckAllocStartPeriod, ResolveString(936158))
                 Case modEnums.enmPayrollFormat.RECKON_IIF_FILE
-                    CType(GetAllocStartPeriodCheck2(Me), ButtonBase).Text = CStr(ResolveString(392172))
+                    CType(GetAllocStartPeriodCheck(Me), ButtonBase).Text = CStr(ResolveString(392172))
                 Case modEnums.enmPayrollFormat.KEYPAY, modEnums.enmPayrollFormat.KEYPAY_TIMES
                     SetButtonText52(nckAllocStartPeriod, ResolveString(391884))
                 Case modEnums.enmPayrollFormat.SYMPAC
-                    SetButtonText52(GetAllocStartPeriodCheck2(Me), ResolveString(392088))
+                    SetButtonText52(GetAllocStartPeriodCheck(Me), ResolveString(392088))
                 Case modEnums.enmPayrollFormat.HR3
-                    SetButtonText52(GetAllocStartPeriodCheck2(Me), ResolveString(392288))
+                    SetButtonText52(GetAllocStartPeriodCheck(Me), ResolveString(392288))
                     nckAllocStartPeriod.Visible = True
                 Case modEnums.enmPayrollFormat.IPAYROLL
-                    SetButtonText52(GetAllocStartPeriodCheck2(Me), ResolveString(392394))
-                    SetControlVisible24(GetAllocStartPeriodCheck2(Me), True)
+                    SetButtonText52(GetAllocStartPeriodCheck(Me), ResolveString(392394))
+                    SetControlVisible24(GetAllocStartPeriodCheck(Me), True)
             End Select
 
             ' Manual auth is hidden first and then shown only for the four formats below. All four
@@ -806,11 +806,11 @@ Namespace WelroDex
                 Case modEnums.enmPayrollFormat.QUICKBOOKS
                     SetControlVisible24(nlbMyMYOBEmail, False)
                     SetControlVisible24(GetMyobEmailTextBox(Me), False)
-                    SetControlVisible24(GetMyobPasswordLabel2(Me), False)
+                    SetControlVisible24(GetMyobPasswordLabel(Me), False)
                     SetControlVisible24(GetMyobPasswordTextBox(Me), False)
                     CType(GetUserIdTextBox(Me), Control).Visible = False
                     SetControlVisible24(GetPasswordTextBox(Me), False)
-                    CType(GetUserIdLabel2(Me), Control).Visible = False
+                    CType(GetUserIdLabel(Me), Control).Visible = False
                     SetControlVisible24(GetPasswordLabel2(Me), False)
                     SetControlVisible24(nlchkStoreCredentialsGlobally, False)
                 Case modEnums.enmPayrollFormat.MYOB_CLOUD, modEnums.enmPayrollFormat.MYOB_WEB_AUTH_ONCE
@@ -822,16 +822,16 @@ Namespace WelroDex
                         SetControlVisible24(nlbMyMYOBPassword, True)
                         SetControlVisible24(ntbMyMYOBPassword, True)
                     End If
-                    CType(GetUserIdLabel2(Me), Label).Text = StringResources2.StringTable.GetMessageText(936516)
+                    CType(GetUserIdLabel(Me), Label).Text = StringResources2.StringTable.GetMessageText(936516)
                     CType(GetPasswordLabel2(Me), Label).Text = StringResources2.StringTable.GetMessageText(936562)
                 Case modEnums.enmPayrollFormat.RECKON_HOSTED
                     SetLabelText32(nlbMyMYOBEmail, ResolveString(936610))
-                    SetLabelText32(GetMyobPasswordLabel2(Me), ResolveString(936680))
-                    SetLabelText32(GetUserIdLabel2(Me), ResolveString(936728))
+                    SetLabelText32(GetMyobPasswordLabel(Me), ResolveString(936680))
+                    SetLabelText32(GetUserIdLabel(Me), ResolveString(936728))
                     SetLabelText32(GetPasswordLabel2(Me), StringResources2.StringTable.GetMessageText(936780))
                     nlbMyMYOBEmail.Visible = True
                     CType(GetMyobEmailTextBox(Me), Control).Visible = True
-                    SetControlVisible24(GetMyobPasswordLabel2(Me), True)
+                    SetControlVisible24(GetMyobPasswordLabel(Me), True)
                     ntbMyMYOBPassword.Visible = True
                     CType(GetProcessOneAtATime(Me), ButtonBase).Text = CStr(ResolveString(392674))
                 Case modEnums.enmPayrollFormat.RECKON_ONE
@@ -850,14 +850,14 @@ Namespace WelroDex
                     SetControlVisible24(GetMyobHostedCheck(Me), True)
                     SetGroupCheckText(GetMyobHostedCheck(Me), ResolveString(393034))
                     SetLabelText32(nlbMyMYOBEmail, ResolveString(936832))
-                    CType(GetMyobPasswordLabel2(Me), Label).Text = CStr(ResolveString(936860))
+                    CType(GetMyobPasswordLabel(Me), Label).Text = CStr(ResolveString(936860))
                     SetControlVisible24(GetMyobEmailLabel3(Me), True)
                     SetControlVisible24(GetMyobEmailTextBox(Me), True)
-                    SetControlVisible24(GetMyobPasswordLabel2(Me), True)
+                    SetControlVisible24(GetMyobPasswordLabel(Me), True)
                     SetControlVisible24(GetMyobPasswordTextBox(Me), True)
                     SetControlVisible24(GetUserIdTextBox(Me), False)
                     SetControlVisible24(GetPasswordTextBox(Me), False)
-                    SetControlVisible24(GetUserIdLabel2(Me), False)
+                    SetControlVisible24(GetUserIdLabel(Me), False)
                     nlbPassword.Visible = False
                     SetButtonText52(GetProcessOneAtATime(Me), ResolveString(393146))
                 Case modEnums.enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE
@@ -880,21 +880,21 @@ Namespace WelroDex
                     SetControlVisible24(GetPromptForCredentialsCheck(Me), False)
                 Case modEnums.enmPayrollFormat.VIEWPOINT
                     CType(GetMyobEmailLabel3(Me), Label).Text = StringResources2.StringTable.GetMessageText(919814)
-                    SetLabelText32(GetMyobPasswordLabel2(Me), ResolveString(936938))
+                    SetLabelText32(GetMyobPasswordLabel(Me), ResolveString(936938))
                     nlbUserID.Text = StringResources2.StringTable.GetMessageText(936968)
                     nlbPassword.Text = CStr(ResolveString(937006))
                     CType(GetMyobEmailLabel3(Me), Control).Visible = True
                     SetControlVisible24(GetMyobEmailTextBox(Me), True)
-                    SetControlVisible24(GetMyobPasswordLabel2(Me), True)
+                    SetControlVisible24(GetMyobPasswordLabel(Me), True)
                     SetControlVisible24(GetMyobPasswordTextBox(Me), True)
                     SetTextBoxUsePasswordChar(GetMyobPasswordTextBox(Me), False)
                 ' Any format without its own case moves its user-id and password rows to the same
                 ' Top as the email and password rows. Only Top changes; Left and size stay as
                 ' designed.
                 Case Else
-                    CType(GetUserIdLabel2(Me), Control).Top = CType(GetMyobEmailLabel3(Me), Control).Top
+                    CType(GetUserIdLabel(Me), Control).Top = CType(GetMyobEmailLabel3(Me), Control).Top
                     ntbUserID.Top = ntbMyMYOBEmail.Top
-                    CType(GetPasswordLabel2(Me), Control).Top = CType(GetMyobPasswordLabel2(Me), Control).Top
+                    CType(GetPasswordLabel2(Me), Control).Top = CType(GetMyobPasswordLabel(Me), Control).Top
                     ntbPassword.Top = ntbMyMYOBPassword.Top
             End Select
 
@@ -902,15 +902,15 @@ Namespace WelroDex
             ' KEYPAY password override anything set there.
             Select Case PayrollFormat
                 Case modEnums.enmPayrollFormat.XERO_API
-                    CType(GetUserIdLabel2(Me), Label).Text = StringResources2.StringTable.GetMessageText(937044)
+                    CType(GetUserIdLabel(Me), Label).Text = StringResources2.StringTable.GetMessageText(937044)
                     SetLabelText32(GetPasswordLabel2(Me), StringResources2.StringTable.GetMessageText(937074))
                 Case modEnums.enmPayrollFormat.KEYPAY, modEnums.enmPayrollFormat.KEYPAY_TIMES
-                    SetLabelText32(GetUserIdLabel2(Me), ResolveString(937104))
+                    SetLabelText32(GetUserIdLabel(Me), ResolveString(937104))
                     SetControlVisible24(nlbPassword, False)
                     ntbPassword.Visible = False
                     SetButtonText52(GetProcessOneAtATime(Me), ResolveString(937136))
                 Case modEnums.enmPayrollFormat.IPAYROLL
-                    SetLabelText32(GetUserIdLabel2(Me), ResolveString(101256))
+                    SetLabelText32(GetUserIdLabel(Me), ResolveString(101256))
                     CType(GetPasswordLabel2(Me), Label).Text = CStr(ResolveString(232406))
             End Select
 
@@ -935,15 +935,15 @@ Namespace WelroDex
                 Case modEnums.enmPayrollFormat.MYOB_ADVANCED_API
                     ' The timesheet status combo is cleared before its four items are added, so
                     ' repeat entries never build up.
-                    SetLabelText32(GetTimesheetStatusLabel2(Me), StringResources2.StringTable.GetMessageText(393300))
-                    CType(GetTimesheetStatusCombo2(Me), ComboBox).Items.Clear()
+                    SetLabelText32(GetTimesheetStatusLabel(Me), StringResources2.StringTable.GetMessageText(393300))
+                    CType(GetTimesheetStatusCombo(Me), ComboBox).Items.Clear()
                     cbTimesheetStatus.Items.Add(StringResources2.StringTable.GetMessageText(393326))
                     cbTimesheetStatus.Items.Add(StringResources2.StringTable.GetMessageText(156184))
-                    CType(GetTimesheetStatusCombo2(Me), ComboBox).Items.Add(ResolveString(156204))
-                    CType(GetTimesheetStatusCombo2(Me), ComboBox).Items.Add(ResolveString(156234))
+                    CType(GetTimesheetStatusCombo(Me), ComboBox).Items.Add(ResolveString(156204))
+                    CType(GetTimesheetStatusCombo(Me), ComboBox).Items.Add(ResolveString(156234))
                     ' The timesheet status combo starts 5 pixels to the right of its label.
                     ' Example: label Left 10 and Width 80 put the combo at Left 95.
-                    cbTimesheetStatus.Left = lblTimesheetStatus.Left + CType(GetTimesheetStatusLabel2(Me), Control).Width + 5
+                    cbTimesheetStatus.Left = lblTimesheetStatus.Left + CType(GetTimesheetStatusLabel(Me), Control).Width + 5
                     CType(GetJobTypeCombo(Me), ComboBox).Items.Add(StringResources2.StringTable.GetMessageText(393690))
                     CType(GetJobTypeCombo(Me), ComboBox).Items.Add(StringResources2.StringTable.GetMessageText(393788))
                     SetControlVisible24(GetSplitTimesheetBatchesCheck2(Me), True)
@@ -1010,7 +1010,7 @@ Namespace WelroDex
             Global.WelroDex.frmLorvoNoConfig.SetTextBoxUsePasswordChar(target, value)
         End Sub
 
-        Friend Shared Function GetAllocStartPeriodCheck2(ByVal target As Object) As Object
+        Friend Shared Function GetAllocStartPeriodCheck(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckAllocStartPeriod
         End Function
 
@@ -1018,7 +1018,7 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckAllocStartPeriod
         End Function
 
-        Friend Shared Function GetByDepartmentCheck2(ByVal target As Object) As Object
+        Friend Shared Function GetByDepartmentCheck(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nckByDepartment
         End Function
 
@@ -1026,7 +1026,7 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nraByDept
         End Function
 
-        Friend Shared Function GetByRoleCheck2(ByVal target As Object) As Object
+        Friend Shared Function GetByRoleCheck(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).ncklByRole
         End Function
 
@@ -1054,7 +1054,7 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlvCoFiles
         End Function
 
-        Friend Shared Function GetConnectCombo2(ByVal target As Object) As Object
+        Friend Shared Function GetConnectCombo(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).ConnectComboBox
         End Function
 
@@ -1094,7 +1094,7 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).DriverLabel
         End Function
 
-        Friend Shared Function GetEditButton5(ByVal target As Object) As Object
+        Friend Shared Function GetEditButton(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nbtEdit
         End Function
 
@@ -1174,7 +1174,7 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).nlpMYOBNew
         End Function
 
-        Friend Shared Function GetMyobPasswordLabel2(ByVal target As Object) As Object
+        Friend Shared Function GetMyobPasswordLabel(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).MyobPasswordLabel
         End Function
 
@@ -1258,11 +1258,11 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).btnTimesheetColOrder
         End Function
 
-        Friend Shared Function GetTimesheetStatusCombo2(ByVal target As Object) As Object
+        Friend Shared Function GetTimesheetStatusCombo(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).TimesheetStatusComboBox
         End Function
 
-        Friend Shared Function GetTimesheetStatusLabel2(ByVal target As Object) As Object
+        Friend Shared Function GetTimesheetStatusLabel(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).TimesheetStatusLabel
         End Function
 
@@ -1274,7 +1274,7 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).UnlinkApiButton
         End Function
 
-        Friend Shared Function GetUserIdLabel2(ByVal target As Object) As Object
+        Friend Shared Function GetUserIdLabel(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).UserIdLabel
         End Function
 
@@ -1286,11 +1286,11 @@ Namespace WelroDex
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).XeroFullManualCheckBox
         End Function
 
-        Friend Shared Function GetXeroIndividuallyCheck2(ByVal target As Object) As Object
+        Friend Shared Function GetXeroIndividuallyCheck(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).XeroIndividuallyCheckBox
         End Function
 
-        Friend Shared Function GetXeroManualCheck2(ByVal target As Object) As Object
+        Friend Shared Function GetXeroManualCheck(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).XeroManualCheck
         End Function
 
@@ -1302,11 +1302,11 @@ Namespace WelroDex
             Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
         End Sub
 
-        Friend Shared Sub SetByDepartmentCheck2(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetByDepartmentCheck(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).nckByDepartment = DirectCast(value, NewCheckBox)
         End Sub
 
-        Friend Shared Sub SetByDepartmentRadio2(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetByDepartmentRadio(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).ByDepartmentRadioButton = DirectCast(value, RadioButton)
         End Sub
 
@@ -1326,7 +1326,7 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).ByRoleRadioButton = DirectCast(value, RadioButton)
         End Sub
 
-        Friend Shared Sub SetCancelButton16(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetCancelButton(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).nbtCancel = DirectCast(value, NewButton)
         End Sub
 
@@ -1338,7 +1338,7 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).nraCheckRates = DirectCast(value, NewGroupOption)
         End Sub
 
-        Friend Shared Sub SetConnectCombo2(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetConnectCombo(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).ConnectComboBox = DirectCast(value, ComboBox)
         End Sub
 
@@ -1362,7 +1362,7 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).ncoDriver = DirectCast(value, NewCombo)
         End Sub
 
-        Friend Shared Sub SetEditButton2(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetEditButton(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).EditButton = DirectCast(value, Button)
         End Sub
 
@@ -1370,7 +1370,7 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).EnableServiceItemsCheckBox = DirectCast(value, CheckBox)
         End Sub
 
-        Friend Shared Sub SetEnterpriseRadio3(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetEnterpriseRadio(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).EnterpriseRadioButton = DirectCast(value, RadioButton)
         End Sub
 
@@ -1402,7 +1402,7 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).updMaxTimeoutMYOB = DirectCast(value, NumericUpDown)
         End Sub
 
-        Friend Shared Sub SetMyobEmailLabel2(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetMyobEmailLabel(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).MyobEmailLabel = DirectCast(value, Label)
         End Sub
 
@@ -1470,7 +1470,7 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).nckProcessOneAtATime = DirectCast(value, NewCheckBox)
         End Sub
 
-        Friend Shared Sub SetRegFixButton2(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetRegFixButton(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).nbtRegFix = DirectCast(value, NewButton)
         End Sub
 
@@ -1498,11 +1498,11 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).TimesheetStatusLabel = DirectCast(value, Label)
         End Sub
 
-        Friend Shared Sub SetUnlinkApiButton3(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetUnlinkApiButton(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).UnlinkApiButton = DirectCast(value, Button)
         End Sub
 
-        Friend Shared Sub SetUpdateHourlyOption2(ByVal target As Object, ByVal value As Object)
+        Friend Shared Sub SetUpdateHourlyOption(ByVal target As Object, ByVal value As Object)
             DirectCast(target, frmNewLookSettingsPayrollConnection).UpdateHourlyOption = DirectCast(value, uctGroupOption)
         End Sub
 
@@ -1514,7 +1514,7 @@ Namespace WelroDex
             DirectCast(target, frmNewLookSettingsPayrollConnection).ntbUserID = DirectCast(value, NewTextBox)
         End Sub
 
-        Friend Shared Function GetMyobCheck2(ByVal target As Object) As Object
+        Friend Shared Function GetMyobCheck(ByVal target As Object) As Object
             Return DirectCast(target, frmNewLookSettingsPayrollConnection).chkMYOB
         End Function
 

@@ -48,7 +48,7 @@ Partial Public Class frmNewLookStaffEdit_API
         SetEmailBox(Me, CType(ctlB, TextBox))
 
         ctlA = txtFirstName
-        ctlB = CType(GetFirstNameTextBox2(Me), Control)
+        ctlB = CType(GetFirstNameTextBox(Me), Control)
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         ntbFirstName = CType(ctlB, NewTextBox)
         SetFirstNameBox(Me, CType(ctlA, TextBox))
@@ -89,7 +89,7 @@ Partial Public Class frmNewLookStaffEdit_API
         SetNcoPayLevelAutoAdjust(Me, CType(ctlB, NewCombo))
         cboPayLevelAutoAdjust = CType(ctlA, ComboBox)
 
-        ctlB = CType(GetPayLevelAutoAdjustDatePicker2(Me), Control)
+        ctlB = CType(GetPayLevelAutoAdjustDatePicker(Me), Control)
         ctlA = ndtPayLevelAutoAdjust
         ControlHelpers.ReplaceControl(ctlB, ctlA)
         SetNewPayLevelAutoAdjustPicker(Me, CType(ctlA, NewuctDate))
@@ -152,7 +152,7 @@ Partial Public Class frmNewLookStaffEdit_API
         SetNewAllowGridView(Me, newDataGrid)
         SetAllowGridView(Me, oldDataGrid)
 
-        ctlA = CType(GetCasLoadedLabel2(Me), Control)
+        ctlA = CType(GetCasLoadedLabel(Me), Control)
         ctlB = CType(GetCasLoadLabel(Me), Control)
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         nlbCasLoad = CType(ctlB, NewLabel)
@@ -332,13 +332,13 @@ Partial Public Class frmNewLookStaffEdit_API
         SetNewWorkdayUpDown(Me, newUpDown)
         updWDL = oldUpDown
 
-        ctlA = CType(GetCreateLeaveTemplateButton2(Me), Control)
+        ctlA = CType(GetCreateLeaveTemplateButton(Me), Control)
         ctlB = CType(GetCreateTemplateButton(Me), Control)
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         nbtCreateTemplate = CType(ctlB, NewButton)
         SetCreateLeaveTemplateButton(Me, CType(ctlA, Button))
 
-        ctlB = CType(GetDeleteLeaveTemplateButton2(Me), Control)
+        ctlB = CType(GetDeleteLeaveTemplateButton(Me), Control)
         ctlA = CType(GetDeleteTemplateButton(Me), Control)
         ControlHelpers.ReplaceControl(ctlB, ctlA)
         SetNewDeleteTemplateButton(Me, CType(ctlA, NewButton))
@@ -356,7 +356,7 @@ Partial Public Class frmNewLookStaffEdit_API
         SetNewTemplateFromPicker(Me, CType(ctlA, NewDateTimePicker))
         SetStartTemplateFromPicker(Me, CType(ctlB, DateTimePicker))
 
-        ctlA = CType(GetLeaveStripsPanel2(Me), Control)
+        ctlA = CType(GetLeaveStripsPanel(Me), Control)
         ctlB = CType(GetNonLeaveStripsPanel(Me), Control)
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         pnlNLLeaveStrips = CType(ctlB, Panel)
@@ -416,7 +416,7 @@ Partial Public Class frmNewLookStaffEdit_API
         SetNewClockOnPasswordCheck(Me, CType(ctlA, NewCheckBox))
         SetUsePasswordCheck(Me, CType(ctlB, CheckBox))
 
-        ctlA = CType(GetHideFromNonAdminCheck2(Me), Control)
+        ctlA = CType(GetHideFromNonAdminCheck(Me), Control)
         ctlB = nckHideFromNonAdmin
         ControlHelpers.ReplaceControl(ctlA, ctlB)
         SetNewHideFromNonAdminCheck(Me, CType(ctlB, NewCheckBox))

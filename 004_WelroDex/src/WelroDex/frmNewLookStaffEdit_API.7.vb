@@ -97,10 +97,10 @@ Partial Public Class frmNewLookStaffEdit_API
 
       If Not bNoSplits Then
         dTemplateStart = TextToDate(Format(GetPickerValue(GetTemplateFromPicker(Me)), CStr(GetItemByIndex(17108))))
-        ' With Monday as the first day, GetWeekday2 gives 1 to 7, so subtracting 1 gives a
+        ' With Monday as the first day, GetWeekday gives 1 to 7, so subtracting 1 gives a
         ' Monday-based index from 0 to 6. For example, Wednesday gives 3 - 1 = 2. The message adds
         ' the 1 back for GetWeekdayName.
-        If GetWeekday2(dTemplateStart, FirstDayOfWeek.Monday) - 1 <> _comodFiles.GarviDex.StartingWeekDayIndex Then
+        If GetWeekday(dTemplateStart, FirstDayOfWeek.Monday) - 1 <> _comodFiles.GarviDex.StartingWeekDayIndex Then
           CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(78944))
           MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(421152)) & CStr(GetWeekdayName(_comodFiles.GarviDex.StartingWeekDayIndex + 1, False, FirstDayOfWeek.Monday)) & CStr(GetItemByIndex(17374)), MsgBoxStyle.OkOnly, Nothing)
           SelectControl(GetTemplateFromPicker(Me))
@@ -205,7 +205,7 @@ Partial Public Class frmNewLookStaffEdit_API
     End If
 
     'limit hours
-    If CType(GetLimitHoursCheckBox(Me), uctGroupCheck)(False) AndAlso CompareDecimals2(nudLimitHours.Value, 0D) = 0 Then
+    If CType(GetLimitHoursCheckBox(Me), uctGroupCheck)(False) AndAlso CompareDecimals(nudLimitHours.Value, 0D) = 0 Then
       CType(GetMainScrollPanel(Me), ClientControls.ButtonListPanel)(True) = CStr(GetItemByIndex(969256))
       MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(422492)), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(GetLimitHoursNumeric(Me))
@@ -213,7 +213,7 @@ Partial Public Class frmNewLookStaffEdit_API
     End If
 
     'minimum hours
-    If CType(GetMinHoursCheckBox(Me), uctGroupCheck)(False) AndAlso CompareDecimals2(CType(ReadMinHoursUpDown(Me), NumericUpDown).Value, 0D) = 0 Then
+    If CType(GetMinHoursCheckBox(Me), uctGroupCheck)(False) AndAlso CompareDecimals(CType(ReadMinHoursUpDown(Me), NumericUpDown).Value, 0D) = 0 Then
       scrMain(True) = StringResources2.StringTable.GetMessageText(969256)
       MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringResources2.StringTable.GetMessageText(422638), MsgBoxStyle.OkOnly, Nothing)
       nudMinHours.Focus()
@@ -223,7 +223,7 @@ Partial Public Class frmNewLookStaffEdit_API
     'override limit hours
     If CType(GetOverrideLimitHoursSetCheckBox(Me), uctGroupCheck)(False) AndAlso
         CType(GetOverrideLimitHoursValueCheckBox(Me), uctGroupCheck)(False) AndAlso
-        CompareDecimals2(GetNumericValue2(GetOverrideLimitHoursValueNumeric(Me)), 0D) = 0 Then
+        CompareDecimals(GetNumericValue2(GetOverrideLimitHoursValueNumeric(Me)), 0D) = 0 Then
       scrMain(True) = CStr(GetItemByIndex(354794))
       MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(422492)), MsgBoxStyle.OkOnly, Nothing)
       FocusControl3(GetOverrideLimitHoursValueNumeric(Me))
@@ -294,10 +294,10 @@ Partial Public Class frmNewLookStaffEdit_API
     sFullName = ""
     ' If either name part is blank, the other part is used alone. Otherwise both are joined with
     ' item 4832.
-    If CStr(GetNewTextBoxText(GetFirstNameTextBox2(Me))).Trim() = "" Then
+    If CStr(GetNewTextBoxText(GetFirstNameTextBox(Me))).Trim() = "" Then
       sFullName = TrimText(GetNewTextBoxText(ntbSurname))
     ElseIf CompareStrings20(ntbSurname.Text.Trim(), "", False) = 0 Then
-      sFullName = CStr(GetNewTextBoxText(GetFirstNameTextBox2(Me))).Trim()
+      sFullName = CStr(GetNewTextBoxText(GetFirstNameTextBox(Me))).Trim()
     Else
       sFullName = CStr(ConcatThreeStrings8(TrimText(GetNewTextBoxText(ntbFirstName)), GetItemByIndex(4832), CType(GetSurnameTextBox2(Me), NewTextBox).Text.Trim()))
     End If
@@ -315,7 +315,7 @@ Partial Public Class frmNewLookStaffEdit_API
 
     'contracted hours per week
     iGroupIdx = FindGroupIndex(mpayUse, GetNewComboText(GetPayGroupCombo(Me)))
-    If mbHrsPerReq AndAlso CompareDecimals2(nudHours.Value, 0D) = 0 Then
+    If mbHrsPerReq AndAlso CompareDecimals(nudHours.Value, 0D) = 0 Then
       sMsg = StringResources2.StringTable.GetMessageText(125882)
       ' A weekly-salary group gets message 125904. So does any group that is neither
       ' fortnightly-salaried nor on fortnightly timesheets. Every other case keeps 125882.
@@ -417,7 +417,7 @@ Partial Public Class frmNewLookStaffEdit_API
             siteItem = Nothing
           Next
 
-          MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(423444)) & CType(GetFirstNameTextBox2(Me), NewTextBox).Text & CStr(GetItemByIndex(4832)) & CStr(GetNewTextBoxText(GetSurnameTextBox2(Me))) & CStr(GetItemByIndex(423476)) & sSiteList, MsgBoxStyle.OkOnly, Nothing)
+          MessageDialogs.MessageBoxCompat.ShowMessage(Me, CStr(GetItemByIndex(423444)) & CType(GetFirstNameTextBox(Me), NewTextBox).Text & CStr(GetItemByIndex(4832)) & CStr(GetNewTextBoxText(GetSurnameTextBox2(Me))) & CStr(GetItemByIndex(423476)) & sSiteList, MsgBoxStyle.OkOnly, Nothing)
           Return False
         End If
       End If

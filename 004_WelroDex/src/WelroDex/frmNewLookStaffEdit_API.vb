@@ -175,7 +175,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(target, frmNewLookStaffEdit_API).nbtCancel
     End Function
 
-    Friend Shared Function GetCasLoadedLabel2(ByVal target As Object) As Object
+    Friend Shared Function GetCasLoadedLabel(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookStaffEdit_API).CasLoadedLabel
     End Function
 
@@ -255,7 +255,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(target, frmNewLookStaffEdit_API).CostCentreLabel
     End Function
 
-    Friend Shared Function GetCreateLeaveTemplateButton2(ByVal target As Object) As Object
+    Friend Shared Function GetCreateLeaveTemplateButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookStaffEdit_API).CreateLeaveTemplateButton
     End Function
 
@@ -275,7 +275,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(target, frmNewLookStaffEdit_API).DbParallelRefreshButton
     End Function
 
-    Friend Shared Function GetDeleteLeaveTemplateButton2(ByVal target As Object) As Object
+    Friend Shared Function GetDeleteLeaveTemplateButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookStaffEdit_API).DeleteLeaveTemplateButton
     End Function
 
@@ -355,7 +355,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(target, frmNewLookStaffEdit_API).nlblExportedForPayroll
     End Function
 
-    Friend Shared Function GetFirstNameTextBox2(ByVal target As Object) As Object
+    Friend Shared Function GetFirstNameTextBox(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookStaffEdit_API).ntbFirstName
     End Function
 
@@ -391,7 +391,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(target, frmNewLookStaffEdit_API).chkHasSpouse
     End Function
 
-    Friend Shared Function GetHideFromNonAdminCheck2(ByVal target As Object) As Object
+    Friend Shared Function GetHideFromNonAdminCheck(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookStaffEdit_API).HideFromNonAdminCheck
     End Function
 
@@ -439,7 +439,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(target, ListViewItem).Tag
     End Function
 
-    Friend Shared Function GetLeaveStripsPanel2(ByVal target As Object) As Object
+    Friend Shared Function GetLeaveStripsPanel(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookStaffEdit_API).LeaveStripsPanel
     End Function
 
@@ -683,7 +683,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(target, frmNewLookStaffEdit_API).nlbPayLevelAutoAdjustDate
     End Function
 
-    Friend Shared Function GetPayLevelAutoAdjustDatePicker2(ByVal target As Object) As Object
+    Friend Shared Function GetPayLevelAutoAdjustDatePicker(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookStaffEdit_API).PayLevelAutoAdjustDatePicker
     End Function
 
@@ -896,7 +896,7 @@ Partial Public Class frmNewLookStaffEdit_API
     End Sub
 
     Friend Shared Sub SetControlTag2(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, Control).Tag = DirectCast(value, Object)
+        DirectCast(target, Control).Tag = value
     End Sub
 
     Friend Shared Sub SetCopyFromAnotherWeekButton(ByVal target As Object, ByVal value As Object)
@@ -1084,7 +1084,7 @@ Partial Public Class frmNewLookStaffEdit_API
     End Sub
 
     Friend Shared Sub SetNewComboSelectedValue(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, NewCombo).SelectedValue = DirectCast(value, Object)
+        DirectCast(target, NewCombo).SelectedValue = value
     End Sub
 
     Friend Shared Sub SetNewContractedHoursCheck(ByVal target As Object, ByVal value As Object)
@@ -1424,7 +1424,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return Global.WelroDex.MessageBox.modMessageBox.Show(DirectCast(owner, IWin32Window), CStr(text), CStr(caption), buttons, icon, defaultButton)
     End Function
 
-    Friend Shared Function CompareDecimals2(ByVal first As Decimal, ByVal second As Decimal) As Integer
+    Friend Shared Function CompareDecimals(ByVal first As Decimal, ByVal second As Decimal) As Integer
         Return Decimal.Compare(first, second)
     End Function
 
@@ -1660,7 +1660,7 @@ Partial Public Class frmNewLookStaffEdit_API
         Return DirectCast(item, StaffUtilsv2_0.modAPIStaffv2_0.SiteUsage.Item).GetPaysheetStartDatesString
     End Function
 
-    Friend Shared Function GetWeekday2(ByVal value As Date, ByVal firstDay As FirstDayOfWeek) As Integer
+    Friend Shared Function GetWeekday(ByVal value As Date, ByVal firstDay As FirstDayOfWeek) As Integer
         Return Weekday(value, firstDay)
     End Function
 

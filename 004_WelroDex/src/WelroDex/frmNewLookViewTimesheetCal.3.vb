@@ -95,7 +95,7 @@ Partial Public Class frmNewLookViewTimesheetCal
 
         ' Each of these list views gets an empty column before its settings are copied to the
         ' restyled list views below, so this must stay ahead of the copy calls.
-        Call CType(GetStoresListView2(Me), ListView).Columns.Add("")
+        Call CType(GetStoresListView(Me), ListView).Columns.Add("")
         Call CType(GetWeeksListView(Me), ListView).Columns.Add("")
         Call CType(GetNamesListView2(Me), ListView).Columns.Add("")
 
@@ -106,7 +106,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         ' fields, so the restyled control and the original both stay reachable from the form.
         AppSettings.ControlHelpers.ReplaceControl(ctlSecond, ctlFirst)
         npnlStep0 = CType(ctlFirst, Panel)
-        SetStep0Panel2(Me, CType(ctlSecond, Panel))
+        SetStep0Panel(Me, CType(ctlSecond, Panel))
 
         ctlFirst = pnlStep1
         ctlSecond = npnlStep1
@@ -124,7 +124,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         ctlSecond = CType(GetNewStep3Panel(Me), Control)
         AppSettings.ControlHelpers.ReplaceControl(ctlFirst, ctlSecond)
         npnlStep3 = CType(ctlSecond, Panel)
-        SetStep3Panel2(Me, CType(ctlFirst, Panel))
+        SetStep3Panel(Me, CType(ctlFirst, Panel))
 
         ctlSecond = CType(GetDetailPanel2(Me), Control)
         ctlFirst = CType(GetDetailPanel3(Me), Control)
@@ -153,7 +153,7 @@ Partial Public Class frmNewLookViewTimesheetCal
 
         'Date pickers
         ctlFirst = CType(GetFromPicker(Me), Control)
-        ctlSecond = CType(GetFromDatePicker4(Me), Control)
+        ctlSecond = CType(GetFromDatePicker(Me), Control)
         AppSettings.ControlHelpers.ReplaceControl(ctlFirst, ctlSecond)
         ndtpFrom = CType(ctlSecond, NewDateTimePicker)
         dtpFrom = CType(ctlFirst, DateTimePicker)
@@ -171,17 +171,17 @@ Partial Public Class frmNewLookViewTimesheetCal
         SetNextButton2(Me, CType(ctlSecond, NewButton))
         SetNextButton(Me, CType(ctlFirst, Button))
 
-        ctlSecond = CType(GetPrevButton3(Me), Control)
+        ctlSecond = CType(GetPrevButton(Me), Control)
         ctlFirst = CType(GetNewPrevButton(Me), Control)
         AppSettings.ControlHelpers.ReplaceControl(ctlSecond, ctlFirst)
         SetPrevButton2(Me, CType(ctlFirst, NewButton))
         SetPrevButton4(Me, CType(ctlSecond, Button))
 
-        ctlFirst = CType(GetCancelButton38(Me), Control)
+        ctlFirst = CType(GetCancelButton(Me), Control)
         ctlSecond = nlbClose
         AppSettings.ControlHelpers.ReplaceControl(ctlFirst, ctlSecond)
         SetCloseButton(Me, CType(ctlSecond, NewButton))
-        SetCancelButton21(Me, CType(ctlFirst, Button))
+        SetCancelButton(Me, CType(ctlFirst, Button))
 
         ctlSecond = CType(GetPrintButton2(Me), Control)
         ctlFirst = nbtnPrint
@@ -193,15 +193,15 @@ Partial Public Class frmNewLookViewTimesheetCal
         ctlSecond = nbtnPrintTimesheet
         AppSettings.ControlHelpers.ReplaceControl(ctlFirst, ctlSecond)
         SetNewPrintTimesheetButton(Me, CType(ctlSecond, NewButton))
-        SetPrintTimesheetButton2(Me, CType(ctlFirst, Button))
+        SetPrintTimesheetButton(Me, CType(ctlFirst, Button))
 
-        ctlSecond = CType(GetPrintSummaryButton2(Me), Control)
+        ctlSecond = CType(GetPrintSummaryButton(Me), Control)
         ctlFirst = nbtnPrintSummary
         AppSettings.ControlHelpers.ReplaceControl(ctlSecond, ctlFirst)
         nbtnPrintSummary = CType(ctlFirst, NewButton)
-        SetPrintSummaryButton3(Me, CType(ctlSecond, Button))
+        SetPrintSummaryButton(Me, CType(ctlSecond, Button))
 
-        ctlFirst = CType(GetSendToTesterButton2(Me), Control)
+        ctlFirst = CType(GetSendToTesterButton(Me), Control)
         ctlSecond = CType(GetNewSendToTesterButton(Me), Control)
         AppSettings.ControlHelpers.ReplaceControl(ctlFirst, ctlSecond)
         SetSendToTesterButton(Me, CType(ctlSecond, NewButton))
@@ -214,7 +214,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         btnAwardCompare = CType(ctlSecond, Button)
 
         'Group options
-        ctlFirst = CType(GetDateRangeOption3(Me), Control)
+        ctlFirst = CType(GetDateRangeOption(Me), Control)
         ctlSecond = noptDateRange
         AppSettings.ControlHelpers.ReplaceControl(ctlFirst, ctlSecond)
         noptDateRange = CType(ctlSecond, NewGroupOption)
@@ -233,14 +233,14 @@ Partial Public Class frmNewLookViewTimesheetCal
         SetInstructLabel(Me, CType(ctlSecond, NewLabel))
         SetBaseInstructLabel(Me, CType(ctlFirst, Label))
 
-        ctlSecond = CType(GetCountHeadingLabel3(Me), Control)
+        ctlSecond = CType(GetCountHeadingLabel(Me), Control)
         ctlFirst = nlblCountHeading
         AppSettings.ControlHelpers.ReplaceControl(ctlSecond, ctlFirst)
         SetCountHeadingLabel3(Me, CType(ctlFirst, NewLabel))
         SetCountHeadingLabel2(Me, CType(ctlSecond, Label))
 
         ctlFirst = lblCount
-        ctlSecond = CType(GetCountLabel2(Me), Control)
+        ctlSecond = CType(GetCountLabel(Me), Control)
         AppSettings.ControlHelpers.ReplaceControl(ctlFirst, ctlSecond)
         SetCountLabel(Me, CType(ctlSecond, NewLabel))
         lblCount = CType(ctlFirst, Label)

@@ -116,7 +116,7 @@ Partial Public Class frmNewLookViewTimesheetCal
             miCurrentStep = 2
         ElseIf IsFromPreSubmit Then
             Me.btnNext.Visible = False
-            CType(GetPrevButton3(Me), Control).Visible = False
+            CType(GetPrevButton(Me), Control).Visible = False
 
             ' Identify whether to show a 1 or 2 week TimeSheet range
             With Me

@@ -144,7 +144,7 @@ Partial Public Class frmNewLookViewTimesheetCal
             Next
 
             InvalidateControl2(GetStripsPanel(Me))
-            UpdateControl2(pnlStrips)
+            UpdateControl(pnlStrips)
         End If
 
         InvalidateSurface(Me)
@@ -197,7 +197,7 @@ Partial Public Class frmNewLookViewTimesheetCal
 
         ' While step 2 is visible the Next button lines up with the detail panel. Otherwise it
         ' sits 146 pixels right of the previous button.
-        SetControlLeft2(GetNextButton2(Me), If(GetControlVisible(npnlStep2), DirectCast(GetDetailPanel3(Me), Control).Left, GetControlLeft4(GetNewPrevButton(Me)) + 146))
+        SetControlLeft(GetNextButton2(Me), If(GetControlVisible(npnlStep2), DirectCast(GetDetailPanel3(Me), Control).Left, GetControlLeft(GetNewPrevButton(Me)) + 146))
     End Sub
 
 End Class

@@ -79,7 +79,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         Return DirectCast(target, frmNewLookViewTimesheetCal).ngrdBreakdown
     End Function
 
-    Friend Shared Function GetCancelButton38(ByVal target As Object) As Object
+    Friend Shared Function GetCancelButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).btnCancel
     End Function
 
@@ -87,19 +87,19 @@ Partial Public Class frmNewLookViewTimesheetCal
         Return DirectCast(target, CheckBox).Checked
     End Function
 
-    Friend Shared Function GetControlLeft4(ByVal target As Object) As Integer
+    Friend Shared Function GetControlLeft(ByVal target As Object) As Integer
         Return DirectCast(target, Control).Left
     End Function
 
-    Friend Shared Function GetCountHeadingLabel3(ByVal target As Object) As Object
+    Friend Shared Function GetCountHeadingLabel(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).lblCountHeading
     End Function
 
-    Friend Shared Function GetCountLabel2(ByVal target As Object) As Object
+    Friend Shared Function GetCountLabel(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).nlblCount
     End Function
 
-    Friend Shared Function GetDateRangeOption3(ByVal target As Object) As Object
+    Friend Shared Function GetDateRangeOption(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).optDateRange
     End Function
 
@@ -115,7 +115,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         Return DirectCast(target, frmNewLookViewTimesheetCal).nckFlipTimes
     End Function
 
-    Friend Shared Function GetFromDatePicker4(ByVal target As Object) As Object
+    Friend Shared Function GetFromDatePicker(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).ndtpFrom
     End Function
 
@@ -159,7 +159,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         Return DirectCast(target, frmNewLookViewTimesheetCal).btnNext
     End Function
 
-    Friend Shared Function GetPrevButton3(ByVal target As Object) As Object
+    Friend Shared Function GetPrevButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).btnPrev
     End Function
 
@@ -167,7 +167,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         Return DirectCast(target, frmNewLookViewTimesheetCal).btnPrint
     End Function
 
-    Friend Shared Function GetPrintSummaryButton2(ByVal target As Object) As Object
+    Friend Shared Function GetPrintSummaryButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).btnPrintSummary
     End Function
 
@@ -175,7 +175,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         Return DirectCast(target, frmNewLookViewTimesheetCal).btnPrintTimesheet
     End Function
 
-    Friend Shared Function GetSendToTesterButton2(ByVal target As Object) As Object
+    Friend Shared Function GetSendToTesterButton(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).btnSendToTester
     End Function
 
@@ -187,7 +187,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         Return DirectCast(target, frmNewLookViewTimesheetCal).pnlStep2
     End Function
 
-    Friend Shared Function GetStoresListView2(ByVal target As Object) As Object
+    Friend Shared Function GetStoresListView(ByVal target As Object) As Object
         Return DirectCast(target, frmNewLookViewTimesheetCal).lvwStores
     End Function
 
@@ -231,7 +231,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
     End Sub
 
-    Friend Shared Sub SetCancelButton21(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetCancelButton(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmNewLookViewTimesheetCal).btnCancel = DirectCast(value, Button)
     End Sub
 
@@ -243,7 +243,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         DirectCast(target, frmNewLookViewTimesheetCal).nlbClose = DirectCast(value, NewButton)
     End Sub
 
-    Friend Shared Sub SetControlLeft2(ByVal target As Object, ByVal value As Integer)
+    Friend Shared Sub SetControlLeft(ByVal target As Object, ByVal value As Integer)
         DirectCast(target, Control).Left = value
     End Sub
 
@@ -311,11 +311,11 @@ Partial Public Class frmNewLookViewTimesheetCal
         DirectCast(target, frmNewLookViewTimesheetCal).btnPrint = DirectCast(value, Button)
     End Sub
 
-    Friend Shared Sub SetPrintSummaryButton3(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetPrintSummaryButton(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmNewLookViewTimesheetCal).btnPrintSummary = DirectCast(value, Button)
     End Sub
 
-    Friend Shared Sub SetPrintTimesheetButton2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetPrintTimesheetButton(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmNewLookViewTimesheetCal).btnPrintTimesheet = DirectCast(value, Button)
     End Sub
 
@@ -323,7 +323,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         DirectCast(target, frmNewLookViewTimesheetCal).nbtnSendToTester = DirectCast(value, NewButton)
     End Sub
 
-    Friend Shared Sub SetStep0Panel2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetStep0Panel(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmNewLookViewTimesheetCal).pnlStep0 = DirectCast(value, Panel)
     End Sub
 
@@ -339,7 +339,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         DirectCast(target, frmNewLookViewTimesheetCal).pnlStep2 = DirectCast(value, Panel)
     End Sub
 
-    Friend Shared Sub SetStep3Panel2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetStep3Panel(ByVal target As Object, ByVal value As Object)
         DirectCast(target, frmNewLookViewTimesheetCal).pnlStep3 = DirectCast(value, Panel)
     End Sub
 
@@ -403,7 +403,7 @@ Partial Public Class frmNewLookViewTimesheetCal
         DirectCast(target, Control).Update()
     End Sub
 
-    Friend Shared Sub UpdateControl2(ByVal target As Object)
+    Friend Shared Sub UpdateControl(ByVal target As Object)
         DirectCast(target, Control).Update()
     End Sub
 
