@@ -99,7 +99,7 @@ Partial Public Class frmNewLookClockListForRoster
 #End Region
 
 #Region "G: Event Handlers"
-    Private Sub OnClockListFontChanged(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub OnFormShown(sender As Object, e As EventArgs) Handles Me.Shown
         _displayFont = nlvClockedIn.Font
         LoadClockTimes()
         LoadDepts()

@@ -62,7 +62,7 @@ Public Class frmNewLookEditTravelLogBook
 
     End Sub
 
-    Private Sub CancelClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grdLogBook.BeforeEdit
+    Private Sub grdLogBook_BeforeEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grdLogBook.BeforeEdit
 
         '0	Code
         '1	Date

@@ -6,7 +6,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
 
 #Region " Import "
 
-    Private Sub ImportDepartmentsAndRoles()
+    Private Sub ImportFromReckonHosted()
         Dim sRID As String
         Dim lRoles As List(Of String)
         Dim QBPostString As String

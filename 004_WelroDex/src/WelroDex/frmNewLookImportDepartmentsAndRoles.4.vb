@@ -6,7 +6,7 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
     ''' Fills the import grid with customers or classes from the company file that are not yet held
     ''' as departments (IncludeRoles) or as site allowances.
     ''' </summary>
-    Private Sub ImportDepartmentsAndRoles2()
+    Private Sub ImportFromQuickBooks()
         Dim companyToOpen As String = ""
         Dim qbSessionManager As Interop.QBFC10.QBSessionManager = New Interop.QBFC10.QBSessionManager
         Dim responseMsgSet As Interop.QBFC10.IMsgSetResponse = Nothing

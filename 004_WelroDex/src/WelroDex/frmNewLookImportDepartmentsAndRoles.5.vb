@@ -11,7 +11,7 @@ Namespace WelroDex
       ''' Fills the import grid with payroll role and department names that have no match yet. The
       ''' grid is cleared first, so any early exit leaves it empty.
       ''' </summary>
-      Private Sub ImportDepartmentsAndRoles3()
+      Private Sub ImportFromViewpoint()
          Dim userId As String
          Dim password As String
          Dim email As String

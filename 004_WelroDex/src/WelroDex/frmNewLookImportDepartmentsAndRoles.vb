@@ -103,13 +103,13 @@ Partial Public Class frmNewLookImportDepartmentsAndRoles
             Select Case AppSettings.PayrollFormat
 
                 Case modEnums.enmPayrollFormat.VIEWPOINT
-                    ImportDepartmentsAndRoles3()
+                    ImportFromViewpoint()
 
                 Case modEnums.enmPayrollFormat.RECKON_HOSTED, modEnums.enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE
-                    ImportDepartmentsAndRoles()
+                    ImportFromReckonHosted()
 
                 Case modEnums.enmPayrollFormat.QUICKBOOKS
-                    ImportDepartmentsAndRoles2()
+                    ImportFromQuickBooks()
 
                 Case modEnums.enmPayrollFormat.MYOB_ADVANCED_API
                     ImportMyobJobs()

@@ -99,19 +99,19 @@ Partial Public Class frmNewLookLeave
             Exit Sub
         End If
     End Sub
-    Private Sub NWBtnShowNext_Leave57(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowNextLarge(ByVal sender As Object, ByVal e As System.EventArgs)
         Me.nlcMain.Process_Increase_Large()
         LoadCalendar()
     End Sub
-    Private Sub NWBtnShowNext_Leave58(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowNextSmall(ByVal sender As Object, ByVal e As System.EventArgs)
         Me.nlcMain.Process_Increase_Small()
         LoadCalendar()
     End Sub
-    Private Sub NWBtnShowNext_Leave59(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowPreviousSmall(ByVal sender As Object, ByVal e As System.EventArgs)
         Me.nlcMain.Process_Decrease_Small()
         LoadCalendar()
     End Sub
-    Private Sub NWBtnShowNext_Leave60(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowPreviousLarge(ByVal sender As Object, ByVal e As System.EventArgs)
         Me.nlcMain.Process_Decrease_Large()
         LoadCalendar()
     End Sub

@@ -49,7 +49,7 @@ Public Class frmNewLookLeaveTemplateList
     End Sub
 
 
-    Private Sub PopulateForm(ByVal a As Object, ByVal b As EventArgs) Handles Me.Resize
+    Private Sub OnFormResize(ByVal a As Object, ByVal b As EventArgs) Handles Me.Resize
         SetSizing()
     End Sub
 

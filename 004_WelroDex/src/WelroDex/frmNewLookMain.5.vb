@@ -7,7 +7,7 @@ Namespace WelroDex
 Partial Class frmNewLookMain
     Inherits Form
 
-    Private Sub OnFormLoad2(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles Me.Load
         Dim screenBounds As Rectangle = Screen.FromControl(Me).Bounds
         ' Below 1024x768 the form always closes; only the message and the stored layout choice
         ' differ.

@@ -4,7 +4,7 @@ Namespace WelroDex
 Partial Public Class frmNewLookMain
     Inherits Form
 
-    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub OnFormShown(sender As Object, e As EventArgs) Handles Me.Shown
         ' Setting Normal first makes the Maximized assignment a real state change, so the window
         ' maximises even if it was already marked Maximized.
         Me.WindowState = FormWindowState.Normal

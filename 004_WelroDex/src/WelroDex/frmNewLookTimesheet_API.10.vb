@@ -58,7 +58,7 @@ Partial Public Class frmNewLookTimesheet_API
 
         For intRow = 0 To CType(GetSubmitGrid(Me), DataGridView).RowCount - 1
             strRowKey = CStr(ToStringValue(GetCellTag(GetRowHeaderCell(CType(GetGridRows(GetSubmitGrid(Me)), DataGridViewRowCollection)(intRow)))))
-            strRosterText = CStr(RunTextHelper(modSession.Username, strRowKey))
+            strRosterText = CStr(GetStaffFirstDepartment(modSession.Username, strRowKey))
 
             For intCol = 0 To CountColumns(_payGroup.Columns) - 1
                 strColName = _payGroup.Columns(intCol).Name

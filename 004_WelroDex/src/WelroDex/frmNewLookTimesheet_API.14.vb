@@ -119,7 +119,7 @@ Partial Public Class frmNewLookTimesheet_API
 		End Try
 	End Sub
 
-	Private Sub OnPrintClick(sender As Object, e As EventArgs) Handles nbtViewCalcs.Click
+	Private Sub OnViewCalcsClick(sender As Object, e As EventArgs) Handles nbtViewCalcs.Click
 		Dim submitted As clSubmitted
 		Dim customAward As ObsaTo.Core.CustomisedAward
 

@@ -16,7 +16,7 @@ Partial Public Class frmNewLookTimesheet_API
 
 #Region "New Form Events"
 
-    Private Sub OnSubmitClick2(ByVal sender As Object, ByVal e As System.EventArgs) Handles nlbFinaliseAll.Click
+    Private Sub OnFinaliseAllClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles nlbFinaliseAll.Click
         ' Declining the prompt leaves every day untouched; the message text depends on whether the
         ' site pays by clock times.
         If ShowMessageWithButtons(Me, LookupByIndex(987404) & If(_comodFiles.SiteSettings.TCP.DefaultPays.DefaultMethod = modEnums.enmDefaultMethod.PAY_BY_CLOCK_TIMES, LookupByIndex(37760), Global.StringTable.StringTable.GetMessageText(987656)), LookupByIndex(143256), System.Windows.Forms.MessageBoxButtons.YesNo) <> System.Windows.Forms.DialogResult.Yes Then

@@ -106,7 +106,7 @@ Partial Public Class frmNewLookTimesheet_API
 		' Handlers are detached so that loading the saved options into the check boxes does not
 		' rebuild the grid; they are re-attached once everything is set.
 		RemoveHandler nckHideEmptyRows.CheckedChanged, AddressOf OnHideEmptyRowsToggled
-		RemoveHandler nckHideEmptyCols.CheckedChanged, AddressOf LoadTimesheetForm
+		RemoveHandler nckHideEmptyCols.CheckedChanged, AddressOf OnHideEmptyColsChanged
 		RemoveHandler nckHideManualCols.CheckedChanged, AddressOf OnHideManualColsChanged
 
 		nckHideEmptyRows.Checked = _comodFiles.LocOpts.Time.HideEmptyRows
@@ -126,7 +126,7 @@ Partial Public Class frmNewLookTimesheet_API
 		nbtSavePreSub.Visible = Not _isReadOnly
 
 		AddHandler nckHideEmptyRows.CheckedChanged, AddressOf OnHideEmptyRowsToggled
-		AddHandler nckHideEmptyCols.CheckedChanged, AddressOf LoadTimesheetForm
+		AddHandler nckHideEmptyCols.CheckedChanged, AddressOf OnHideEmptyColsChanged
 		AddHandler nckHideManualCols.CheckedChanged, AddressOf OnHideManualColsChanged
 
 	End Sub

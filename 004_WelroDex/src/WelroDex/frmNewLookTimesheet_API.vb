@@ -452,7 +452,7 @@ Partial Public Class frmNewLookTimesheet_API
         PayrollExport.PayrollExporter.SaveTimesheetAndStaff(DirectCast(form, Form), DirectCast(settings, clGarviDexSettings), startDate, submitted, DirectCast(originalTimesheet, ObsaTo.Core.Timesheet), DirectCast(timesheet, ObsaTo.Core.Timesheet), a, b, c, d)
     End Sub
 
-    Friend Shared Function RunTextHelper(ByVal siteCode As Object, ByVal staffCode As Object) As Object
+    Friend Shared Function GetStaffFirstDepartment(ByVal siteCode As Object, ByVal staffCode As Object) As Object
         Return RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(CStr(siteCode), CStr(staffCode))
     End Function
 

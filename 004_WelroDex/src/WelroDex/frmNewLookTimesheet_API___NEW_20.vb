@@ -13,7 +13,7 @@ Partial Public Class frmNewLookTimesheet_API
 	''' Unless read-only, edits are saved and the modified flag cleared before the option is stored
 	''' and the rows are rebuilt.
 	''' </summary>
-	Private Sub LoadTimesheetForm(sender As System.Object, e As System.EventArgs) Handles nckHideEmptyCols.CheckedChanged
+	Private Sub OnHideEmptyColsChanged(sender As System.Object, e As System.EventArgs) Handles nckHideEmptyCols.CheckedChanged
 		Using waiting As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
 			If Not _isReadOnly Then
 				SaveSubmittedTimesheet(False, True)
@@ -241,7 +241,7 @@ Partial Public Class frmNewLookTimesheet_API
 	End Sub
 
 
-	Private Sub InitialiseSales(sender As System.Object, e As System.EventArgs) Handles ndgSales.Resize
+	Private Sub OnSalesGridResize(sender As System.Object, e As System.EventArgs) Handles ndgSales.Resize
 		ndgSales.Refresh()
 		ndgSales.Invalidate()
 	End Sub
