@@ -127,7 +127,7 @@ Partial Public Class frmNewLookImportAccruals
 
         ' A custom-layout entry appears only when at least one custom layout exists globally and a
         ' mapping was found for this payroll format and the site's batch.
-        If GetFileMappingCount2(_comodFiles.GlobalSettings.ListOF_CustomAccrualImportLayout) > 0 Then
+        If GetFileMappingCount(_comodFiles.GlobalSettings.ListOF_CustomAccrualImportLayout) > 0 Then
 
             If bHasMapping Then
 
@@ -182,7 +182,7 @@ Partial Public Class frmNewLookImportAccruals
     ''' This handles the Next click. If the selector still shows the first item, it is moved to the
     ''' second.
     ''' </summary>
-    Private Sub OnSelectFileChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nbtNext.Click
+    Private Sub OnNextClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles nbtNext.Click
 
         Dim sValue As String
 
@@ -198,7 +198,7 @@ Partial Public Class frmNewLookImportAccruals
     ''' This is the reverse of the Next handler: it moves the selector from the second item back to
     ''' the first. No Handles clause wires it here.
     ''' </summary>
-    Private Sub OnFormatChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPreviousClicked(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim sValue As String
 
@@ -362,7 +362,7 @@ Partial Public Class frmNewLookImportAccruals
         Return DirectCast(target, frmNewLookImportAccruals).nlgrpFileDetails
     End Function
 
-    Friend Shared Function GetFileMappingCount2(ByVal target As Object) As Integer
+    Friend Shared Function GetFileMappingCount(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of clsGenericAccrImport.clsFileMapping)).Count
     End Function
 
@@ -379,7 +379,7 @@ Partial Public Class frmNewLookImportAccruals
     End Function
 
     Friend Shared Sub SetComboDataSource(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, NewCombo).DataSource = DirectCast(value, Object)
+        DirectCast(target, NewCombo).DataSource = value
     End Sub
 
     Friend Shared Sub SetControlVisible15(ByVal control As Object, ByVal visible As Boolean)
