@@ -111,7 +111,7 @@ Namespace WelroDex
         If indexFound >= 0 Then
 
           ' SetmbCheck has already stored the new state, so this reads the value after the change.
-          Dim xValue As Boolean = DirectCast(GetParentCombo(Me), NewCombo)._checkStates(indexFound)
+          Dim xValue As Boolean = GetParentCombo(Me)._checkStates(indexFound)
 
           If ICS IsNot Nothing Then
 
@@ -157,7 +157,7 @@ Namespace WelroDex
 
       Dim FI As Integer = ControlList.IndexOf(Foritem)
       If FI >= 0 Then
-        DirectCast(GetParentCombo(Me), NewCombo)._checkStates(FI) = IsChecked
+        GetParentCombo(Me)._checkStates(FI) = IsChecked
       End If
 
     End Sub
@@ -254,17 +254,17 @@ Namespace WelroDex
 
           ' Checked item texts are joined in index order with line breaks. For example, if items 0
           ' and 2 are checked, the result is "A" & vbCrLf & "C".
-          For zz = 0 To GetFlagCount(DirectCast(GetParentCombo(Me), NewCombo)._checkStates) - 1
-            If DirectCast(GetParentCombo(Me), NewCombo)._checkStates(zz) Then
+          For zz = 0 To GetFlagCount(GetParentCombo(Me)._checkStates) - 1
+            If GetParentCombo(Me)._checkStates(zz) Then
               selectedCount = selectedCount + 1
               w = w & If(w = "", "", vbCrLf) & CStr(GetControlText(ControlList.Item(zz)))
             End If
           Next
 
           If GetFlagCount(mParentCombo._checkStates) = selectedCount Then
-            ReturnStext = DirectCast(GetParentCombo(Me), NewCombo)._zeroSelectionText
+            ReturnStext = GetParentCombo(Me)._zeroSelectionText
           ElseIf selectedCount = 0 Then
-            ReturnStext = DirectCast(GetParentCombo(Me), NewCombo)._defaultSelectionText
+            ReturnStext = GetParentCombo(Me)._defaultSelectionText
           Else
             ReturnStext = w
           End If

@@ -144,7 +144,7 @@ Partial Public Class frmNewComboPopup
     End Function
 
     Friend Shared Sub SetControlTag(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, Control).Tag = DirectCast(value, Object)
+        DirectCast(target, Control).Tag = value
     End Sub
 
     Friend Shared Sub SetDialogResult(ByVal target As Object, ByVal value As DialogResult)

@@ -257,7 +257,7 @@ Partial Public Class frmNewLookBatchMobileClockin
     Public Sub Setaction(Action As String)
         ' Only visible rows with an email are ticked or unticked; any Action other than "Yes" or
         ' "No" changes nothing.
-        With CType(Me.nlfgrdStaff, NewFlexGrid)
+        With Me.nlfgrdStaff
             Dim SelCol As Integer = .Cols.IndexOf("Select")
             For row As Integer = .Rows.Fixed To .Rows.Count - 1
                 If .Rows(row).Visible Then

@@ -81,7 +81,7 @@ Partial Public Class frmNewLookClockListForRoster
         ' no filtering.
         If pnlDepartments.Visible Then
             For iDept As Integer = 0 To Me.cboDepartments.CheckedItems.Count - 1
-                lstDepartments.Add(CType(Me.cboDepartments, NewCombo).CheckedItems(iDept))
+                lstDepartments.Add(Me.cboDepartments.CheckedItems(iDept))
             Next
         End If
 
@@ -215,7 +215,7 @@ Partial Public Class frmNewLookClockListForRoster
             Exit Sub
         End If
 
-        Dim nlComboBox As NewCombo = CType(Me.cboDepartments, NewCombo)
+        Dim nlComboBox As NewCombo = Me.cboDepartments
 
         nlComboBox.Items.Clear()
 

@@ -257,7 +257,7 @@ Partial Public Class frmNewLookMain
                                             Next
                                         End If
                                     Else
-                                        SelectedDepts.Add(CStr(cboOptions.Text))
+                                        SelectedDepts.Add(cboOptions.Text)
                                     End If
                                 End If
 

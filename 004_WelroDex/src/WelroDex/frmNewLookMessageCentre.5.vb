@@ -156,7 +156,7 @@ Partial Public Class frmNewLookMessageCentre
 
     Private Sub PopulateGridRows(sender As Object, e As EventArgs)
 
-        Dim grid As NewFlexGrid = CType(nlGrdStaff, NewFlexGrid)
+        Dim grid As NewFlexGrid = nlGrdStaff
         ' Redraw is turned off so the grid does not repaint after every cell change.
         grid.Redraw = False
 

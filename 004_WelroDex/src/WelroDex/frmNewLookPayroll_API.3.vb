@@ -224,17 +224,17 @@ Partial Public Class frmNewLookPayroll_API
 
         Dim m_newnewlv As NewListView
 
-        m_newnewlv = CType(nlvReady, NewListView)
+        m_newnewlv = nlvReady
         ' Rebuilds from the lists kept by the last UpdateStoreStatus without querying the service
         ' again, so only the layout changes.
         Call PopulateSiteList(m_newnewlv, Me._notSubmittedIds, True)
         nlvReady = m_newnewlv
 
-        m_newnewlv = CType(nlvNotSubmitted, NewListView)
+        m_newnewlv = nlvNotSubmitted
         Call PopulateSiteList(m_newnewlv, Me._notSubmittedSiteIds, False)
         nlvNotSubmitted = m_newnewlv
 
-        m_newnewlv = CType(nlvProcessed, NewListView)
+        m_newnewlv = nlvProcessed
         Call PopulateSiteList(m_newnewlv, Me._pendingIds, False)
         nlvProcessed = m_newnewlv
 

@@ -46,7 +46,7 @@ Partial Public Class frmNewLookTimesheet_API
             End If
 
             Dim lists As ObsaTo.Core.Lists = Nothing
-            If Not ListUtilsv2_0.modAPIListv2_0.Get(CType(Me, Form), Cloud.Session.modSession.Username, True, False, False, True, False, lists, False) Then
+            If Not ListUtilsv2_0.modAPIListv2_0.Get(Me, Cloud.Session.modSession.Username, True, False, False, True, False, lists, False) Then
                 Return False
             End If
 
