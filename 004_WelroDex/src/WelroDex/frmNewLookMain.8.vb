@@ -75,7 +75,7 @@ Namespace WelroDex
                 Case 3
                     ' This returns before the list is cleared, so the hidden dropdown keeps its
                     ' old items.
-                    If _currentState = 0 Then
+                    If _currentState = DisplayState.Normal Then
                         SetControlVisible(GetOptionsCombo(Me), False)
                         Return
                     End If

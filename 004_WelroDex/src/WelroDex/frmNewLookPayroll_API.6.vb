@@ -144,8 +144,8 @@ Partial Public Class frmNewLookPayroll_API
                 ' These formats keep the main payroll format even when parallel payrolls run.
                 ' Every other format switches both the local and the global settings to their
                 ' parallel form.
-                Case CType(4, enmPayrollFormat), CType(5, enmPayrollFormat), enmPayrollFormat.XERO_API, enmPayrollFormat.MYOB_CLOUD, _
-                    enmPayrollFormat.RECKON_HOSTED, CType(46, enmPayrollFormat), CType(47, enmPayrollFormat), enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE
+                Case enmPayrollFormat.MYOB, enmPayrollFormat.QUICKBOOKS, enmPayrollFormat.XERO_API, enmPayrollFormat.MYOB_CLOUD, _
+                    enmPayrollFormat.RECKON_HOSTED, enmPayrollFormat.XERO_WEB_AUTH_ONCE, enmPayrollFormat.MYOB_WEB_AUTH_ONCE, enmPayrollFormat.RECKON_HOSTED_AUTH_ONCE
                 Case Else
                     useParallelPayroll = True
                     localGlobalSettings.PayrollFormat = localGlobalSettings.ParallelPayrollFormat
@@ -193,18 +193,18 @@ Partial Public Class frmNewLookPayroll_API
             groupKey = differences.Keys(groupIdx)
             section = New clPrintData.SectionDetail("", 10, 28, 100, False)
             headingRow = New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 14, FontStyle.Bold, False)
-            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(320602), CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
-            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(25432), CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
-            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(365430), CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
-            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(365484), CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
+            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(320602), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(25432), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(365430), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+            headingRow.Cells.AddText(Global.StringTable.StringTable.GetMessageText(365484), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
             section.HeadingRows.Add(headingRow)
 
             For rowIdx As Integer = 0 To differences(groupKey).Count - 1
                 detailRow = New clPrintData.RowDetail(30, modPrint.enumTextAlignment.MiddleCentre, 12, FontStyle.Regular)
-                detailRow.Cells.AddText(differences(groupKey)(rowIdx).FirstName, CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
-                detailRow.Cells.AddText(differences(groupKey)(rowIdx).Surname, CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
-                detailRow.Cells.AddText(CStr(differences(groupKey)(rowIdx).BaseHourlyRate), CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
-                detailRow.Cells.AddText(CStr(differences(groupKey)(rowIdx).XeroBaseHourlyRate), CType(-1, modPrint.enumTextAlignment), CType(-1, clPrintData.enumBorders), CType(-1, clPrintData.enumBorders), False, Nothing)
+                detailRow.Cells.AddText(differences(groupKey)(rowIdx).FirstName, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+                detailRow.Cells.AddText(differences(groupKey)(rowIdx).Surname, modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+                detailRow.Cells.AddText(CStr(differences(groupKey)(rowIdx).BaseHourlyRate), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
+                detailRow.Cells.AddText(CStr(differences(groupKey)(rowIdx).XeroBaseHourlyRate), modPrint.enumTextAlignment.NotSet, clPrintData.enumBorders.NotSet, clPrintData.enumBorders.NotSet, False, Nothing)
                 section.Rows.Add(detailRow)
             Next
 
