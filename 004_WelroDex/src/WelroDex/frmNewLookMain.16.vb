@@ -41,7 +41,7 @@ Partial Public Class frmNewLookMain
         ShowContextMenu(GetRosterTag(Me), Me, New Point(GetRight(nnoOptions), GetTop(GetOptionsNotify(Me)) + 5), LeftRightAlignment.Left)
     End Sub
 
-    Private Sub ShowFormattedMessage(ByVal intNumber As Integer) Handles mfrmNewLookLeaveTemplateList.SelectedLeaveTemplate
+    Private Sub LoadSelectedLeaveTemplate(ByVal intNumber As Integer) Handles mfrmNewLookLeaveTemplateList.SelectedLeaveTemplate
         Dim strPrefix As String = Global.StringTable.StringTable.GetMessageText(837146)
         ' The file name is prefix, then the fortnightly or other suffix, then the number as text.
         Dim objSuffix As Object = If(_comodFiles.GarviDex.FortnightlyRoster, GetResourceByIndex(246902), GetResourceByIndex(246926))
@@ -78,7 +78,7 @@ Partial Public Class frmNewLookMain
             AddControl(GetControls(GetMainPanel(Me)), GetRosterView())
             SetDock(GetRosterView(), DockStyle.Fill)
 
-            Dim ctlEditor As Global.RosterForms2.RosterEditor = CType(CObj(GetRosterView()), Global.RosterForms2.RosterEditor)
+            Dim ctlEditor As Global.RosterForms2.RosterEditor = CType(GetRosterView(), Global.RosterForms2.RosterEditor)
             RefreshView(ctlEditor)
             ' A failed template load reloads the main view and returns. Undo history, the API send
             ' and the visible roster view are left as they were.
@@ -94,15 +94,15 @@ Partial Public Class frmNewLookMain
         End Using
 
         ' Set after the overlay is disposed, and only when the template loaded.
-        _alertLoadState = CType(7, AlertLoadState)
+        _alertLoadState = AlertLoadState.RosterDetail1
         LoadMainView(Date.MinValue, Date.MinValue)
     End Sub
 
-    Private Sub ShowStatusMessage(ByVal strFile As String) Handles TemplateListForm.SelectedTemplate
+    Private Sub LoadSelectedTemplate(ByVal strFile As String) Handles TemplateListForm.SelectedTemplate
         LoadRosterFile(strFile, False)
     End Sub
 
-    Private Sub ShowMessageById(ByVal intMonth As Integer) Handles RotationListForm.SelectedRotation
+    Private Sub ShowSelectedRotation(ByVal intMonth As Integer) Handles RotationListForm.SelectedRotation
         ShowRosterMonth(intMonth, False)
     End Sub
 
@@ -115,37 +115,37 @@ Partial Public Class frmNewLookMain
     Private Sub InitPayrollFormat()
         Dim blnClearControls As Boolean
 
-        ' Only view modes 2 and 3 trigger a reload. Each state is reset before LoadMainView so the
+        ' Only the alerts and roster-edit views trigger a reload. Each state is reset before LoadMainView so the
         ' reload sees the new value.
         Select Case _viewMode
-            Case CType(2, ViewMode)
+            Case ViewMode.Alerts
                 Select Case _alertLoadState
-                    Case CType(3, AlertLoadState) To CType(6, AlertLoadState)
+                    Case AlertLoadState.HomeDetail1 To AlertLoadState.HomeDetail4
                         Using tx As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
-                            _alertLoadState = CType(0, AlertLoadState)
+                            _alertLoadState = AlertLoadState.Home
                             LoadMainView(Date.MinValue, Date.MinValue)
                         End Using
-                    ' States 7 to 9 move to 13 when the logged-in user contains the resource text,
-                    ' otherwise to 1.
-                    Case CType(7, AlertLoadState) To CType(9, AlertLoadState)
+                    ' Roster details move to the manager menu when the logged-in user contains the resource text,
+                    ' otherwise to the roster menu.
+                    Case AlertLoadState.RosterDetail1 To AlertLoadState.RosterDetail3
                         Using tx As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
                             If ContainsText(_loggedInUser, GetResourceByIndex(837146)) Then
-                                _alertLoadState = CType(13, AlertLoadState)
+                                _alertLoadState = AlertLoadState.ManagerMenu
                             Else
-                                _alertLoadState = CType(1, AlertLoadState)
+                                _alertLoadState = AlertLoadState.RosterMenu
                             End If
                             LoadMainView(Date.MinValue, Date.MinValue)
                         End Using
-                    Case CType(10, AlertLoadState) To CType(12, AlertLoadState)
+                    Case AlertLoadState.StaffDetail1 To AlertLoadState.StaffDetail3
                         Using tx As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
-                            _alertLoadState = CType(2, AlertLoadState)
+                            _alertLoadState = AlertLoadState.StaffMenu
                             LoadMainView(Date.MinValue, Date.MinValue)
                         End Using
                 End Select
-            Case CType(3, ViewMode)
-                If _currentState = CType(1, DisplayState) Then
+            Case ViewMode.RosterEdit
+                If _currentState = DisplayState.Loading Then
                     Using tx As New Global.AppSettings.ControlHelpers.WaitingOverlay(Me)
-                        _currentState = CType(0, DisplayState)
+                        _currentState = DisplayState.Normal
                         LoadMainView(Date.MinValue, Date.MinValue)
                     End Using
                 End If
