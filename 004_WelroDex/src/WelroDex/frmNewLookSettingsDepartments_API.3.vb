@@ -81,7 +81,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
 
             Me.nckPromptDeptAtClockOn.Checked = _comodFiles.SiteSettings.PromptForDeptAtClockon
 
-            Me.nchkDeptRequiredAtClockin.Enabled = CBool(Me.nckPromptDeptAtClockOn.Checked)
+            Me.nchkDeptRequiredAtClockin.Enabled = Me.nckPromptDeptAtClockOn.Checked
             Me.nchkDeptRequiredAtClockin.Visible = Not _comodFiles.GarviDex.Custom.NoPromptForClockOnRoleOnDesktop
             ' This is ticked only when role or department is mandatory and the custom flag does
             ' not hide the role prompt.
@@ -92,7 +92,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
             Me.nckShowDeptFilter(False) = _comodFiles.SiteSettings.AllowDeptFilteringInTime
             Me.nckShowClockedInRegardless.Checked = Not _comodFiles.SiteSettings.DisableShowingStaffFromFilter
 
-            ' Issue 0001155: can now forcibly disable UseLinkedRoles using a managerial switch
+            ' UseLinkedRoles can be forcibly disabled using a managerial switch
             nckLinkDeptsRoles.Enabled = _comodFiles.GarviDex.DepartmentOption = enmDeptOptions.ALLOW_SETUP_AT_SITE AndAlso
                 Not _comodFiles.GarviDex.ThisLocationIsPayrollBureau
 
@@ -131,7 +131,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
         _comodFiles.SiteSettings.AllowDeptFilteringInTime = Me.nckShowDeptFilter(False)
         _comodFiles.SiteSettings.DisableShowingStaffFromFilter = Not Me.nckShowClockedInRegardless.Checked
 
-        ' Issue 0001155: can now forcibly disable UseLinkedRoles using a managerial switch
+        ' UseLinkedRoles can be forcibly disabled using a managerial switch
         _comodFiles.SiteSettings.UseLinkedRoles = nckLinkDeptsRoles.Checked
 
         ' The role checkbox is disabled when the department prompt is off. In that case the stored
@@ -180,11 +180,11 @@ Partial Public Class frmNewLookSettingsDepartments_API
 
         ' The role checkbox is usable only while the department prompt is ticked, the same rule as
         ' on load.
-        Me.nchkDeptRequiredAtClockin.Enabled = CBool(Me.nckPromptDeptAtClockOn.Checked)
+        Me.nchkDeptRequiredAtClockin.Enabled = Me.nckPromptDeptAtClockOn.Checked
 
     End Sub
 
-#Region "Fix for 842"
+#Region "Department and role linking"
 
     Private Sub OpenDeptRoleLinking(ByVal sender As Object, ByVal e As System.EventArgs)
 
@@ -200,7 +200,7 @@ Partial Public Class frmNewLookSettingsDepartments_API
 
     Private Sub UpdateLinkButtonState(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        btnLink.Enabled = If(nckLinkDeptsRoles.Enabled, CBool(nckLinkDeptsRoles.Checked), False)
+        btnLink.Enabled = If(nckLinkDeptsRoles.Enabled, nckLinkDeptsRoles.Checked, False)
     End Sub
 
 #End Region

@@ -92,13 +92,13 @@ Public Class frmNewLookTemplateList
         ' The row height is measured once on a throwaway picker, so InitialHeight can be worked
         ' out even when no rows are placed.
         Using example As New NewRosterDatePicker
-            itemHeight = example.Height         'Task 2031 - Quick fix to speed up the loading of this dialog
+            itemHeight = example.Height         'Measured once here, to speed up the loading of this dialog
         End Using
 
 
         ' At most 75 rows are placed: with 100 names, i runs 0 to 74; with none, the loop is
         ' skipped.
-        For i As Integer = 0 To If(WithinListOfTemplateNames.Count < 75, WithinListOfTemplateNames.Count, 75) - 1            'Task 1105 - Limited subsequent display to 75 templates, so all can fit and the container can scroll
+        For i As Integer = 0 To If(WithinListOfTemplateNames.Count < 75, WithinListOfTemplateNames.Count, 75) - 1            'Display limited to 75 templates, so all can fit and the container can scroll
 
             'Place in template - we may or may not intend to set the date within this picker
             Dim tempRosterDateControl As New NewRosterDatePicker
