@@ -134,7 +134,7 @@ Partial Public Class frmSalesSettings
             _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC = DeptOrCCList()(0)
         End Try
 
-        SetComboSelectedItem2(GetDefaultDeptCombo(Me), _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC)
+        SetComboSelectedItem(GetDefaultDeptCombo(Me), _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC)
         ' On a combo with no items this assignment throws.
         GetDeptToLinkComboBox(Me).SelectedIndex = 0
     End Sub

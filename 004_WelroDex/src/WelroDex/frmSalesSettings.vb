@@ -60,7 +60,7 @@ Partial Public Class frmSalesSettings
         Return DirectCast(target, frmSalesSettings).cbSalesType
     End Function
 
-    Friend Shared Sub SetComboSelectedItem2(ByVal target As Object, ByVal item As Object)
+    Friend Shared Sub SetComboSelectedItem(ByVal target As Object, ByVal item As Object)
         Global.WelroDex.frmSMSSend.SetComboSelectedItem(target, item)
     End Sub
 

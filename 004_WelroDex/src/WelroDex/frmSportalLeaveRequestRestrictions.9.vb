@@ -153,9 +153,9 @@ Partial Public Class frmSportalLeaveRequestRestrictions
             For r As Integer = 0 To LastRow
                 ' Cell text is upper-cased before comparing. Only rows that pass both checks are
                 ' affected.
-                If CompareStrings(ToUpperText2(GetGridCellValue(grdApprovalActions, r, ResolveIndexedObject(87884)).ToString()), ResolveIndexedObject(12132), False) = 0 Then
-                    If CompareStrings(ToUpperText2(GetGridCellValue(grdApprovalActions, r, ResolveIndexedObject(87864)).ToString()), ResolveIndexedObject(335778), False) = 0 Or _
-                       CStr(ToUpperText2(GetGridCellValue(grdApprovalActions, r, ResolveIndexedObject(87954)).ToString())) = StringResources2.StringTable.GetMessageText(12132) Then
+                If CompareStrings(ToUpperText(GetGridCellValue(grdApprovalActions, r, ResolveIndexedObject(87884)).ToString()), ResolveIndexedObject(12132), False) = 0 Then
+                    If CompareStrings(ToUpperText(GetGridCellValue(grdApprovalActions, r, ResolveIndexedObject(87864)).ToString()), ResolveIndexedObject(335778), False) = 0 Or _
+                       CStr(ToUpperText(GetGridCellValue(grdApprovalActions, r, ResolveIndexedObject(87954)).ToString())) = StringResources2.StringTable.GetMessageText(12132) Then
                         ' Rows are hidden while the check box is ticked and shown again when it is
                         ' cleared, so one call handles both directions.
                         SetCellVisible(GetGridRow(CType(grdApprovalActions, C1FlexGridBase).Rows, r), Not IsCheckBoxChecked(GetCkHideUnhideNtBookable(Me)))

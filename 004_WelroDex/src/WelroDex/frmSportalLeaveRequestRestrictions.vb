@@ -155,7 +155,7 @@ Partial Public Class frmSportalLeaveRequestRestrictions
         Return DirectCast(target, clAccess).UserName
     End Function
 
-    Friend Shared Function ToUpperText2(ByVal text As Object) As Object
+    Friend Shared Function ToUpperText(ByVal text As Object) As Object
         Return Global.WelroDex.Xero.modXero.ToUpperText(text)
     End Function
 

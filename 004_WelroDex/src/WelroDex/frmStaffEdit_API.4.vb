@@ -785,7 +785,7 @@ Partial Public Class frmStaffEdit_API
             SetTextBoxText(txtEmail, mOrig.Email)
         End If
 
-        FocusControl2(GetTxtPayrollCode(Me))
+        FocusControl(GetTxtPayrollCode(Me))
 
         ' With ShowSurnameLast the first name comes first in tab order; otherwise the surname
         ' does.
@@ -997,7 +997,7 @@ Partial Public Class frmStaffEdit_API
                         dictSiteQuals = New APIDictionaryList(Of String, Qualification)()
                         If mOrig.SiteInfo.ContainsKey(CStr(ToStringValue(mOrig.Sites(iSiteQual)))) Then
                             dictSiteQuals = mOrig.SiteInfo(CStr(ToStringValue(mOrig.Sites(iSiteQual)))).Qualifications
-                            For iSiteKey = 0 To GetQualificationCount2(dictSiteQuals) - 1
+                            For iSiteKey = 0 To GetQualificationCount(dictSiteQuals) - 1
                                 sSiteQualKey = dictSiteQuals.Keys(iSiteKey)
                                 iSiteQualIdx = _comodFiles.Qualification.IndexOf(sSiteQualKey)
                                 If iSiteQualIdx <> -1 Then
@@ -1036,7 +1036,7 @@ Partial Public Class frmStaffEdit_API
 
             ' Row 0 is the header, so colouring starts at row 1 and uses each row's qualification
             ' name.
-            For iGridRow = 1 To GetGridRowCount(GetGridRows2(GetQualificationsGrid(Me))) - 1
+            For iGridRow = 1 To GetGridRowCount(GetFlexGridRows(GetQualificationsGrid(Me))) - 1
                 _comodFiles.Colours.GetQualificationColours(DirectCast(GetQualificationsGrid(Me), C1FlexGridBase).Rows(iGridRow)(CStr(ResolveControlIndex(303272))).ToString(), DirectCast(GetRowColStyleNew(GetGridRowAt(DirectCast(GetQualificationsGrid(Me), C1FlexGridBase).Rows, iGridRow)), CellStyle).ForeColor, DirectCast(GetRowColStyleNew(GetGridRowAt(DirectCast(grdQualifications, C1FlexGridBase).Rows, iGridRow)), CellStyle).BackColor)
             Next
         End If

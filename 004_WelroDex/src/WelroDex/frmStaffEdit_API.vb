@@ -460,7 +460,7 @@ Partial Public Class frmStaffEdit_API
         Return Global.WelroDex.AccrualUtilsv2_0.modAPIAccrualv2_0.WasStaffTerminatedBefore(a, BeforeDate)
     End Function
 
-    Friend Shared Function FocusControl2(ByVal a As Object) As Boolean
+    Friend Shared Function FocusControl(ByVal a As Object) As Boolean
         Return Global.WelroDex.frmNewLookSettingsRoster.FocusControl(a)
     End Function
 
@@ -840,7 +840,7 @@ Partial Public Class frmStaffEdit_API
         Return DirectCast(target, frmStaffEdit_API).pnlTABSLoc
     End Function
 
-    Friend Shared Function GetQualificationCount2(ByVal target As Object) As Integer
+    Friend Shared Function GetQualificationCount(ByVal target As Object) As Integer
         Return DirectCast(target, APIDictionaryList(Of String, Qualification)).Count
     End Function
 
@@ -989,7 +989,7 @@ Partial Public Class frmStaffEdit_API
     End Sub
 
     Friend Shared Sub SetControlTag(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, Control).Tag = DirectCast(value, Object)
+        DirectCast(target, Control).Tag = value
     End Sub
 
     Friend Shared Sub SetDisplayName(ByVal target As Object, ByVal value As Object)
@@ -1001,7 +1001,7 @@ Partial Public Class frmStaffEdit_API
     End Sub
 
     Friend Shared Sub SetGridDataSource(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).DataSource = DirectCast(value, Object)
+        DirectCast(target, C1.Win.C1FlexGrid.C1FlexGridBase).DataSource = value
     End Sub
 
     Friend Shared Sub SetNonPayrollStaff(ByVal target As Object, ByVal value As Boolean)
@@ -1044,7 +1044,7 @@ Partial Public Class frmStaffEdit_API
         Global.WelroDex.frmImportAccruals.SetRowVisible(target, value)
     End Sub
 
-    Friend Shared Function GetGridRows2(ByVal grid As Object) As Object
+    Friend Shared Function GetFlexGridRows(ByVal grid As Object) As Object
         Return Global.WelroDex.clsGenericAccrImport.GetGridRows(grid)
     End Function
 

@@ -53,7 +53,7 @@ Namespace WelroDex
             If Not _comodFiles.LocOpts.ShowSurnameLast Then
                 CType(GetSurnameFirstRadio(Me), RadioButton).Checked = True
             Else
-                SetChecked2(GetSurnameLastRadio(Me), True)
+                SetRadioChecked(GetSurnameLastRadio(Me), True)
             End If
 
             SetChecked(GetDailyNotesCheck(Me), _comodFiles.GlobalSettings.Roster.UseDailyNotes)
@@ -214,7 +214,7 @@ Namespace WelroDex
             If Roster.WholeDay_Leave_Request_RosterLeaveAction = clGlobalSettings.clRoster.eLeaveBehaviourIntoRoster.InsertLeaveShift_Into_Roster Then
                 rdInsertLeaveShift_Into_Roster.Checked = True
             ElseIf Roster.WholeDay_Leave_Request_RosterLeaveAction = clGlobalSettings.clRoster.eLeaveBehaviourIntoRoster.RemoveRosterShift_And_UseLeaveShift Then
-                SetChecked2(GetRemoveShiftUseLeaveRadio(Me), True)
+                SetRadioChecked(GetRemoveShiftUseLeaveRadio(Me), True)
             Else
                 rdInsertLeaveShift_Into_Roster.Checked = True
                 rdInsertLeaveShift_Into_Roster.Checked = False

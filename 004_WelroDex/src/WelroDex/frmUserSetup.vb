@@ -221,7 +221,7 @@ Partial Public Class frmUserSetup
         DirectCast(target, CheckBox).Checked = value
     End Sub
 
-    Friend Shared Sub SetChecked2(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetRadioChecked(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, RadioButton).Checked = value
     End Sub
 
@@ -234,7 +234,7 @@ Partial Public Class frmUserSetup
     End Sub
 
     Friend Shared Sub SetSelectedItem(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, ComboBox).SelectedItem = DirectCast(value, Object)
+        DirectCast(target, ComboBox).SelectedItem = value
     End Sub
 
     Friend Shared Sub SetValue(ByVal target As Object, ByVal value As Decimal)
