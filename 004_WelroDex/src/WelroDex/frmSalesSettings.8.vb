@@ -19,7 +19,7 @@ Partial Public Class frmSalesSettings
     ''' preselects the file whose Name matches the saved server name. Every early exit happens
     ''' before the list is cleared, so the existing items stay.
     ''' </summary>
-    Private Sub OnFormLoad2(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RefreshCompanyFiles(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         Dim companyFiles As String = ""
         Dim tmpMYOB As clGlobalSettings.MyobSettings = _comodFiles.GlobalSettings.MYOB

@@ -138,13 +138,13 @@ Partial Public Class frmStaffEdit_API
     Private Sub WireUpComboBoxDropDown(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Skipped in the designer so no handlers are attached there.
         If Me.DesignMode Then Exit Sub
-        AddHandler cboPayLevel.DropDown, AddressOf cmbPayLevel_SaveNow22
+        AddHandler cboPayLevel.DropDown, AddressOf WidenPayLevelDropDown
         ' Both pay level combos share the handler, so each list is widened before it opens
         ' (DetachDropDownHandlers removes it from the same two).
-        AddHandler cboPayLevelAutoAdjust.DropDown, AddressOf cmbPayLevel_SaveNow22
+        AddHandler cboPayLevelAutoAdjust.DropDown, AddressOf WidenPayLevelDropDown
     End Sub
 
-    Private Sub cmbPayLevel_SaveNow22(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub WidenPayLevelDropDown(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim cmbzbox As System.Windows.Forms.ComboBox = sender
         Dim cWidth As Integer = cmbzbox.DropDownWidth
         Dim newWidth As Integer

@@ -65,8 +65,8 @@ Partial Public Class frmStaffEdit_API
 
     Private Sub DetachDropDownHandlers(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         ' Both combo boxes share one DropDown handler, so it is removed from each.
-        RemoveHandler Me.cboPayLevel.DropDown, AddressOf cmbPayLevel_SaveNow22
-        RemoveHandler Me.cboPayLevelAutoAdjust.DropDown, AddressOf cmbPayLevel_SaveNow22
+        RemoveHandler Me.cboPayLevel.DropDown, AddressOf WidenPayLevelDropDown
+        RemoveHandler Me.cboPayLevelAutoAdjust.DropDown, AddressOf WidenPayLevelDropDown
     End Sub
 
     Private Sub ResetTemplateSelection(sender As Object, e As EventArgs)

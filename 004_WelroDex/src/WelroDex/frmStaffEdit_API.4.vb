@@ -14,7 +14,7 @@ Partial Public Class frmStaffEdit_API
     ''' controls show and which are locked by bureau role, payroll format and user rights, then
     ''' loads accruals, skins the form and centres it on its parent.
     ''' </summary>
-    Private Sub LoadStaffEditForm2(sender As Object, e As System.EventArgs)
+    Private Sub LoadStaffEditForm(sender As Object, e As System.EventArgs)
 
         Dim oPayrollFormat As PayrollExporter.IAppInfo
         Dim oParallelPayrollFormat As PayrollExporter.IAppInfo

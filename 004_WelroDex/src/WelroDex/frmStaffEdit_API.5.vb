@@ -169,7 +169,7 @@ Partial Public Class frmStaffEdit_API
 
     End Sub
 
-    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CloseFormHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         Me.Close()
     End Sub
 

@@ -111,7 +111,7 @@ Partial Public Class frmStaffEdit_API
 
     End Function
 
-    Private Sub HandleFormLoad2(sender As Object, e As EventArgs)
+    Private Sub HandleFormLoad(sender As Object, e As EventArgs)
 
         LoadDepartments()
 

@@ -4,7 +4,7 @@ Namespace WelroDex
 Partial Public Class frmStaffEdit_API
     Inherits Form
 
-    Private Sub LoadStaffEditForm(sender As Object, e As EventArgs)
+    Private Sub RefreshParallelPayrollColumns(sender As Object, e As EventArgs)
         Dim clTempcbsSettings As clGlobalSettings
 
         clTempcbsSettings = Clone(Of clGlobalSettings)(GlobalSettings)

@@ -126,7 +126,7 @@ Partial Public Class frmSurveySettings
 
     End Sub
 
-    Private Sub OnFormLoad2(ByVal a As Object, ByVal b As EventArgs)
+    Private Sub OnCloseClick(ByVal a As Object, ByVal b As EventArgs)
         Me.Close()
 
     End Sub
@@ -190,7 +190,7 @@ Partial Public Class frmSurveySettings
 
         question = CStr(grdQuestions(grdQuestions.Row, 0))
 
-        PrepareQuestionDisplay(Me)
+        SuspendControlLayout(Me)
 
         With _currentSurvey
             ' Questions are matched by text, so if two share the same text, ShowQuestion runs for
@@ -202,7 +202,7 @@ Partial Public Class frmSurveySettings
             Next
         End With
 
-        ClearControlFormatting(Me)
+        ResumeControlLayout(Me)
 
     End Sub
 

@@ -123,11 +123,11 @@ Partial Public Class frmSurveySettings
     End Function
 
     ' Layout is held while the chosen question is shown, and laid out once afterwards.
-    Friend Shared Sub PrepareQuestionDisplay(ByVal target As Object)
+    Friend Shared Sub SuspendControlLayout(ByVal target As Object)
         DirectCast(target, Control).SuspendLayout()
     End Sub
 
-    Friend Shared Sub ClearControlFormatting(ByVal target As Object)
+    Friend Shared Sub ResumeControlLayout(ByVal target As Object)
         DirectCast(target, Control).ResumeLayout(True)
     End Sub
 End Class

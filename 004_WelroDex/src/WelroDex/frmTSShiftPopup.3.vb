@@ -77,13 +77,13 @@ Partial Public Class frmTSShiftPopup
     End Sub
 
     Private Sub OnFormLoad(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        ApplyControlStyle(Me)
+        SuspendControlLayout(Me)
         ' HidePanels only reads the flags, so calling it again after LoadData reapplies the
         ' collapse with whatever values the flags hold then.
         HidePanels()
         LoadData()
         HidePanels()
-        SetControlFlagState(Me, True)
+        ResumeControlLayout(Me, True)
     End Sub
 
     Public Sub HidePanels()

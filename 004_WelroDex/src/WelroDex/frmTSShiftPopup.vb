@@ -113,11 +113,11 @@ Partial Public Class frmTSShiftPopup
 
     ' Layout is held while the form loads its data and collapses its panels, then laid out
     ' (performLayout is the flag passed in).
-    Friend Shared Sub ApplyControlStyle(ByVal target As Object)
+    Friend Shared Sub SuspendControlLayout(ByVal target As Object)
         DirectCast(target, Control).SuspendLayout()
     End Sub
 
-    Friend Shared Sub SetControlFlagState(ByVal target As Object, ByVal performLayout As Boolean)
+    Friend Shared Sub ResumeControlLayout(ByVal target As Object, ByVal performLayout As Boolean)
         DirectCast(target, Control).ResumeLayout(performLayout)
     End Sub
 End Class

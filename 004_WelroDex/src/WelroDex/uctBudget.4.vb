@@ -166,7 +166,7 @@ Partial Public Class uctBudget
 
         If Not Helpers2.SkinModule.IsSkinReady Then Exit Sub
 
-        Dim lTheme As clsSkin2.clTheme = GetSessionInstance()
+        Dim lTheme As clsSkin2.clTheme = GetCurrentTheme()
 
         If Not AppSettings.ControlHelpers.CaptureInProgress Then
 

@@ -157,7 +157,7 @@ Partial Public Class uctBudget
     End Function
 
     ''' <summary>The colours of the theme in use.</summary>
-    Private Shared Function GetSessionInstance() As clsSkin2.clTheme
+    Private Shared Function GetCurrentTheme() As clsSkin2.clTheme
         Return Helpers2.SkinModule.CreateTheme()
     End Function
 
