@@ -3,10 +3,10 @@ Namespace WelroDex
         Inherits Form
 
         Private Sub BuildRosterSmsSummary(TodayDate As Date, thisEntry As clHoursRoster, ByVal rowsRow As Integer, ByVal thisStaff As clStaff.Entry, ByVal DayID As Integer, ByVal Initials As String, Checked As Boolean)
-            Dim CurrentThreshold As String = NormaliseIntegerText(CStr(GetStaffEntryValue(thisStaff)))
+            Dim MobileNumber As String = NormaliseIntegerText(CStr(GetStaffMobileNo(thisStaff)))
             Dim thisGroup As clGroups.clPayGroup = CType(GetGroupAt(_comodFiles.Groups, GetCurrentTime()), clGroups.clPayGroup)
-            ' Staff with no threshold value get no message and no list row.
-            If CurrentThreshold = "" Then Exit Sub
+            ' Staff with no mobile number get no message and no list row.
+            If MobileNumber = "" Then Exit Sub
 
             Dim RegLine As String = ""
             Try
@@ -124,7 +124,7 @@ Namespace WelroDex
             thisListViewItem.ToolTipText = ScheduleText
             AddSubItem(GetListViewItemSubItems(thisListViewItem), ScheduleText)
             thisListViewItem.SubItems.Add(CStr(IntToString(thisSMS.UsageCount)))
-            SetListViewItemTag(thisListViewItem, CurrentThreshold)
+            SetListViewItemTag(thisListViewItem, MobileNumber)
             SetListViewItemChecked(thisListViewItem, Checked)
         End Sub
 

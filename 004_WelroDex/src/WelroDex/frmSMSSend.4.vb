@@ -21,7 +21,7 @@ Partial Public Class frmSMSSend
         Dim lCloseTime As String
         Dim lMessage As ClickSend.SMSMessage
 
-        lPhoneNumber = NormaliseIntegerText(CStr(GetStaffEntryValue(aStaff)))
+        lPhoneNumber = NormaliseIntegerText(CStr(GetStaffMobileNo(aStaff)))
         lGroup = CType(GetGroupAt(_comodFiles.Groups, GetCurrentTime()), clGroups.clPayGroup)
         If lPhoneNumber = "" Then Exit Sub
 

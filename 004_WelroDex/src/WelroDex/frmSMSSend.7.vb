@@ -15,7 +15,7 @@ Partial Public Class frmSMSSend
         For i = 0 To J
             If IsStaffTerminated(App.RosterHelpers.CurrentStaff(i)) = False Then
                 If IsIncludedEmployee(Me, i) Then
-                    sMobile = NormaliseIntegerText(CStr(GetStaffEntryValue(App.RosterHelpers.CurrentStaff(i))))
+                    sMobile = NormaliseIntegerText(CStr(GetStaffMobileNo(App.RosterHelpers.CurrentStaff(i))))
                     ' Staff whose number normalises to empty are left out of both the list and the
                     ' lookup.
                     If sMobile <> "" Then
@@ -42,7 +42,7 @@ Partial Public Class frmSMSSend
 
     'Properties for available depts
     Public Function DeptIsAllowed(ByVal Dept As String) As Boolean
-        If AllDepartmentsAccessible2(_comodFiles.Access) Then
+        If AllDepartmentsAccessible(_comodFiles.Access) Then
             Return True
         End If
         If _comodFiles.Access.RestrictDepartments = False Then

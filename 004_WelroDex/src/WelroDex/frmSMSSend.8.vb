@@ -209,7 +209,7 @@ Partial Public Class frmSMSSend
         Err.Clear()
     End Sub
 
-    Friend Shared Function GetStaffEntryValue(entry As Object) As Object
+    Friend Shared Function GetStaffMobileNo(entry As Object) As Object
         Return RosterRules2.StaffRosterHelpers.GetMobileNo(DirectCast(entry, clStaff.Entry))
     End Function
 
@@ -487,7 +487,7 @@ Partial Public Class frmSMSSend
         Return DirectCast(target, frmSMSSend).IncludethisEmployee(StaffIndex)
     End Function
 
-    Friend Shared Function AllDepartmentsAccessible2(target As Object) As Boolean
+    Friend Shared Function AllDepartmentsAccessible(target As Object) As Boolean
         Return DirectCast(target, clAccess).AllDepartmentsAccessible()
     End Function
 

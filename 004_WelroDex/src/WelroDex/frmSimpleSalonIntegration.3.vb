@@ -15,15 +15,15 @@ Partial Public Class frmSimpleSalonIntegration
         Get
             ' A list must be assigned before the first read, since Count is read here without a
             ' Nothing check.
-            If ErrorMessages.Count = 0 Then
+            If mAccessibleSites.Count = 0 Then
                 LoadmAccessibleSites()
             End If
-            Return ErrorMessages
+            Return mAccessibleSites
         End Get
         Set(value As List(Of String))
             ' Keeps the caller's list object itself, so later changes on either side are shared. A
             ' non-empty list skips loading.
-            ErrorMessages = value
+            mAccessibleSites = value
         End Set
     End Property
 

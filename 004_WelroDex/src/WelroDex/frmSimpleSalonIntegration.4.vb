@@ -11,7 +11,7 @@ Partial Public Class frmSimpleSalonIntegration
     Private StaffListsMatching As New ExternalIntegrationStaffListsMatching
     Private _staffSearch As New StaffSearch
     Private OpsSearchSs As New StaffSearch
-    Dim ErrorMessages As New List(Of String)
+    Dim mAccessibleSites As New List(Of String)
     Dim _siteNames As New SortedList(Of String, String)
 
     Dim UtilityHelper As New Utils
@@ -67,34 +67,34 @@ Partial Public Class frmSimpleSalonIntegration
 
     Sub LoadmAccessibleSites()
 
-        ' uu holds site codes. It ends up stored in ErrorMessages at the end of this method.
-        Dim uu As New List(Of String)
+        ' The site codes gathered here end up stored in mAccessibleSites at the end of this method.
+        Dim siteCodes As New List(Of String)
         ' A filled list means the sites were already loaded, so this returns before re-adding
         ' keys. A second Add of the same key throws in a SortedList.
-        If ErrorMessages IsNot Nothing Then
-            If ErrorMessages.Count <> 0 Then
-                uu.AddRange(ErrorMessages)
+        If mAccessibleSites IsNot Nothing Then
+            If mAccessibleSites.Count <> 0 Then
+                siteCodes.AddRange(mAccessibleSites)
                 Exit Sub
             End If
         End If
         If GarviDex.CentralisedPayrollBureau Then
             If GarviDex.ThisLocationIsPayrollBureau = True Then
-                uu.Add(Username)
+                siteCodes.Add(Username)
                 _siteNames.Add(Username, Access.MainSiteName)
                 For x As Integer = 0 To GarviDex.Sites.Count - 1
                     Dim SiteName As String = GarviDex.Sites(x).SiteName
-                    uu.Add(GarviDex.Sites(x).SiteName)
+                    siteCodes.Add(GarviDex.Sites(x).SiteName)
                     ' This throws if a payroll site name repeats a key that is already present,
                     ' such as the current Username.
                     _siteNames.Add(GarviDex.Sites(x).SiteName, GarviDex.Sites(x).FullSiteName)
                 Next
             Else
-                uu.Add(Username)
+                siteCodes.Add(Username)
                 _siteNames.Add(Username, Access.MainSiteName)
 
             End If
         Else
-            uu.Add(Username)
+            siteCodes.Add(Username)
             _siteNames.Add(Username, Access.MainSiteName)
 
         End If
@@ -105,8 +105,8 @@ Partial Public Class frmSimpleSalonIntegration
                 If .SiteIsAvailable(Uname) Then
                     ' This guard keeps codes already added above from being added twice to
                     ' _siteNames.
-                    If uu.Contains(Uname) = False Then
-                        uu.Add(Uname)
+                    If siteCodes.Contains(Uname) = False Then
+                        siteCodes.Add(Uname)
                         _siteNames.Add(Uname, .Sites(x).Name)
                         Continue For
                     End If
@@ -114,7 +114,7 @@ Partial Public Class frmSimpleSalonIntegration
 
             Next
         End With
-        ErrorMessages = uu
+        mAccessibleSites = siteCodes
 
     End Sub
 
