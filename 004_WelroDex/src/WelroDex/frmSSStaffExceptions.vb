@@ -58,7 +58,7 @@ Public Class frmSSStaffExceptions
     ''' With neither exceptions nor alert messages there is nothing to show, and the form closes at
     ''' once.
     ''' </summary>
-    Private Sub New_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub frmSSStaffExceptions_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
         If StaffExceptions Is Nothing Then
 
@@ -526,7 +526,7 @@ RestartProc:
 
     End Function
 
-    Private Sub New_Save(sender As Object, e As EventArgs) Handles btnDone.Click
+    Private Sub btnDone_Click(sender As Object, e As EventArgs) Handles btnDone.Click
 
         ' In message-only mode Done just closes with OK and saves nothing.
         If InfoMode Then

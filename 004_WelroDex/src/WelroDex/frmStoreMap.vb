@@ -220,7 +220,7 @@ Public Class frmStoreMap
     ''' This runs on Shown rather than Load, so rows are filled once each time the form is first
     ''' displayed. The designer check keeps service lookups out of design mode.
     ''' </summary>
-    Private Sub frmStoreMap_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub frmStoreMap_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         If ColorImaging.UiHelpers.IsRunningInDesigner(Me) Then Exit Sub
 
         Dim PayFormat As modEnums.enmPayrollFormat

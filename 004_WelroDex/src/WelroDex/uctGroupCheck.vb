@@ -177,7 +177,7 @@ Public Class uctGroupCheck
         ContainerControl.SendToBack()
     End Sub
 
-    Private Sub uctGroupOption_Resize(sender As Object, e As System.EventArgs) Handles MyBase.Resize
+    Private Sub uctGroupCheck_Resize(sender As Object, e As System.EventArgs) Handles MyBase.Resize
         If Me.IsNewLook Then
             If Not IsReportGenForm Then Exit Sub
         End If
