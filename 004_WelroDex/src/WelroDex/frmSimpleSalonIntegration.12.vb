@@ -137,7 +137,7 @@ Partial Public Class frmSimpleSalonIntegration
     ''' </summary>
     Public Function OperatorCodeMatched(SearchText As String, whichRow As Integer) As Integer
 
-        Dim grd = CType(Me.grdBridaToStaff, NewFlexGrid)
+        Dim grd = Me.grdBridaToStaff
 
         Dim foundRow As Integer
         Dim sitecode As String = CStr(grd.Item(whichRow, StaffListsMatching.col_Name_SITECODE))
@@ -165,7 +165,7 @@ Partial Public Class frmSimpleSalonIntegration
 
     Public Function OperatorCodeExistInSS(SearchText As String, CompanyId As String) As Integer
         Dim foundRow As Integer
-        Dim grd = CType(Me.grdBridaToStaff, NewFlexGrid)
+        Dim grd = Me.grdBridaToStaff
         Dim matchingOperatorCode As Integer = -1
         Dim colOperatorId As Integer
         Dim companyFound As String
@@ -229,7 +229,7 @@ Partial Public Class frmSimpleSalonIntegration
 
         ' A duplicate cancels the row change, but the salon-account check below still runs.
         If matchingOperatorCode > 0 Then
-            Dim staffName As String = CStr(CStr(grdBridaToStaff.Item(matchingOperatorCode, StaffListsMatching.col_Name_STAFFFIRSTNAME)) & " " & grdBridaToStaff.Item(matchingOperatorCode, StaffListsMatching.col_Name_STAFFLASTNAME))
+            Dim staffName As String = CStr(grdBridaToStaff.Item(matchingOperatorCode, StaffListsMatching.col_Name_STAFFFIRSTNAME)) & " " & grdBridaToStaff.Item(matchingOperatorCode, StaffListsMatching.col_Name_STAFFLASTNAME)
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Operator Code already exists for " & staffName, MsgBoxStyle.OkOnly, Nothing)
             grdBridaToStaff.Item(editRow, StaffListsMatching.col_Name_OperatorId) = ""
             grdBridaToStaff.Row = editRow

@@ -44,7 +44,7 @@ Partial Public Class frmSurveySettings
                     ThisQuestion.QuestionType = Surveys.SurveyQuestion.QuestionTypes.FreeText
                     ThisQuestion.SubQuestions.Clear()
                     ThisQuestion.MultipleOptions.Clear()
-                    ThisQuestion.MultiLineText = CBool(.chkMultiLine.Checked)
+                    ThisQuestion.MultiLineText = .chkMultiLine.Checked
                 ElseIf .rdMultipleOptions.Checked AndAlso Not .chkMultipleSelection.Checked Then
                     'Single Choice Type question
                     ThisQuestion.QuestionType = Surveys.SurveyQuestion.QuestionTypes.SingleChoice

@@ -51,7 +51,7 @@ Partial Public Class frmViewTimesheet
         Dim Tab As TabControl, FontLabel As Control
         If mbInitialized Then
 
-            Tab = CType(Me.OneWeekTabs, TabControl)
+            Tab = Me.OneWeekTabs
             ' Fortnightly timesheets lay out the two-week tab control instead of the one-week
             ' tabs.
             If _comodFiles.GarviDex.FortnightlyTimesheet Then _

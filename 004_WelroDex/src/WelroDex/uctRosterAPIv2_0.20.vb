@@ -268,7 +268,7 @@ Partial Class uctRosterAPIv2_0
                 End If
                 SelectedQualifications(ControlIndex) = lllstQualifications
 
-                Dim lcolbtnQualification As Button = CType(lbtnQualification, Button)
+                Dim lcolbtnQualification As Button = lbtnQualification
 
                 If mroShift(ControlIndex).ShiftRef IsNot Nothing Then
 

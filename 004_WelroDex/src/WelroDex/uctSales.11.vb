@@ -53,8 +53,8 @@ Partial Public Class uctSales
         Else
             intProjWagesCol = CType(grdSales, C1FlexGrid).Cols.IndexOf(gsPROLBL)
         End If
-        intProjWagesRow = CInt(intRow) + PROJ_WAGES_LINE_OFFSET
-        intRostWagesRow = CInt(intRow) + ROSTER_HRS_LINE_OFFSET
+        intProjWagesRow = intRow + PROJ_WAGES_LINE_OFFSET
+        intRostWagesRow = intRow + ROSTER_HRS_LINE_OFFSET
 
         ' An empty cell counts as 0. Non-numeric text makes CSng throw.
         If grdSales(intProjWagesRow, intProjWagesCol) <> "" Then
