@@ -11,7 +11,6 @@ Partial Friend Class uctPays
 
 #Region "Scroll"
 
-    '2.4.5 #184
     Private Sub RepositionScrollbar()
 
         Dim right = 0
@@ -80,7 +79,6 @@ Partial Friend Class uctPays
     ''' </summary>
     Private Sub CreatePaysRow(ByVal ControlIndex As Integer, ByVal IsPubHol As Boolean, ByVal LeftCoordForTotals As Integer)
 
-        '#946
         Dim alt = ControlIndex Mod 2 = 1
         Dim top As Integer
 
@@ -93,7 +91,7 @@ Partial Friend Class uctPays
             Else
                 .Text = Format(App.RosterHelpers.RosterDate.AddDays(ControlIndex), CStr(ResolveByIndex(247290)))
             End If
-            '#946 - Make labels bold
+            ' Make labels bold
             .Font = New Font(.Font, FontStyle.Bold)
             .TextAlign = ContentAlignment.MiddleRight
             .Parent = CType(GetShiftParent(Me), Control)
@@ -132,7 +130,7 @@ Partial Friend Class uctPays
             top = FIRST_SHIFT_SELECTOR_TOP + ControlIndex * 48 + ROSTER_STRIP_HEIGHT - 1
         End If
 
-        '#942 - iNT-9967 (1pt) - alignment
+        ' The 1pt offsets keep the staff label aligned
         mlblStaff(ControlIndex).SetBounds(STAFF_LABEL_LEFT + 1, top - ROSTER_STRIP_HEIGHT, SHIFT_SELECTORS_LEFT - STAFF_LABEL_LEFT - STAFF_LABEL_PADDING - 1, If(AppSettings.ControlHelpers.CaptureInProgress, SHIFT_SELECTOR_HEIGHT + ROSTER_STRIP_HEIGHT - 3, 22))
         mlblStaff(ControlIndex).TextAlign = ContentAlignment.MiddleCenter
 

@@ -7,7 +7,7 @@ Namespace WelroDex
 Partial Class uctRosterAPIv2_0
     Inherits System.Windows.Forms.UserControl
 
-    'WAGE-2126: Department mutli select for copy paste should keep the selection for the next copy paste 
+    ' Department mutli select for copy paste should keep the selection for the next copy paste 
 
 
     Public Sub ExtCopyDay(ByVal CopyFromDayIndex As Integer, ByVal CopyNames As Boolean) Implements RosterForms.RosterForm.ILeaveView.ExtCopyDay, RosterDayPicker.DayPickerForm.IDayCopyTarget.ExtCopyDay
