@@ -206,7 +206,7 @@ Partial Friend Class RosterEditor
 
         If _comodFiles.GlobalSettings.Roster.EnableBudgetDollarCheckByDepartment Then
             'By-department.
-            ROSTER = CType(ConvertRosterForPrinting2(GetRosterStartDate(Me.CurrentRoster), Me.CurrentRoster), clRoster)
+            ROSTER = CType(ConvertRosterForPrinting(GetRosterStartDate(Me.CurrentRoster), Me.CurrentRoster), clRoster)
             Variances = RosterCalculations.RosterHelpers.CalculateBudgetVariances(Me.ParentForm, ROSTER, msNewDepartmentFilter, _selectedDepartments)
             ' The heading is written even when no department is over budget. Callers use the
             ' message only when True is returned.
@@ -229,7 +229,7 @@ Partial Friend Class RosterEditor
         End If
 
         'Overall cumulative check.
-        ROSTER = CType(ConvertRosterForPrinting2(GetRosterStartDate(Me.CurrentRoster), Me.CurrentRoster), clRoster)
+        ROSTER = CType(ConvertRosterForPrinting(GetRosterStartDate(Me.CurrentRoster), Me.CurrentRoster), clRoster)
         Variances = RosterCalculations.RosterHelpers.CalculateBudgetVariances(Me.ParentForm, ROSTER, msNewDepartmentFilter, _selectedDepartments)
         ' Only the first variance entry is checked here, and an empty list counts as within
         ' budget.

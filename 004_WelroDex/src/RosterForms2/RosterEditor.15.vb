@@ -142,7 +142,7 @@ Partial Friend Class RosterEditor
             mbChangedForNewLook = True
         Else
             SetUserControlText(Me, BuildAppVersionInfo())
-            SetLabelText48(GetPublishedLabel(Me), "")
+            SetLabelText(GetPublishedLabel(Me), "")
             mbChangedForNewLook = False
         End If
     End Sub

@@ -56,7 +56,7 @@ Namespace RosterForms2
                         End If
                     End If
 
-                    Dim publish As New frmNewLookEmailSend(App.RosterHelpers.RosterDate, ConvertRosterForPrinting2(App.RosterHelpers.RosterDate, CurrentRoster), differences, App.RosterHelpers.RosterType, App.RosterHelpers.DepartmentFilter)
+                    Dim publish As New frmNewLookEmailSend(App.RosterHelpers.RosterDate, ConvertRosterForPrinting(App.RosterHelpers.RosterDate, CurrentRoster), differences, App.RosterHelpers.RosterType, App.RosterHelpers.DepartmentFilter)
                     publish.ShowDialog(Me)
                     If publish.retCancelled Then publish.Dispose() : Return
 
@@ -172,7 +172,7 @@ Namespace RosterForms2
                     ' With SMS turned off, nothing is marked or saved. The user is only offered a
                     ' page to open.
                     If _comodFiles.GarviDex.SMS.Enabled Then
-                        Dim publish As New frmNewLookSMSSend(App.RosterHelpers.RosterDate, ConvertRosterForPrinting2(App.RosterHelpers.RosterDate, CurrentRoster))
+                        Dim publish As New frmNewLookSMSSend(App.RosterHelpers.RosterDate, ConvertRosterForPrinting(App.RosterHelpers.RosterDate, CurrentRoster))
                         publish.ShowDialog(Me)
                         If publish.retCancelled Then publish.Dispose() : Return
 

@@ -37,7 +37,7 @@ Partial Friend Class RosterEditor
 
         'first, make a list of departments, roles and qualifications of the selected staff
         For iDayIndex = 0 To iLastDay Step 1
-            iShiftIndex = GetDayValue(CurrentRoster.Days(dtStart.AddDays(iDayIndex)), GetStaffCode3(_comodFiles.StaffAPI.Items(iStaffIndex)))
+            iShiftIndex = GetDayValue(CurrentRoster.Days(dtStart.AddDays(iDayIndex)), GetStaffCode(_comodFiles.StaffAPI.Items(iStaffIndex)))
             If iShiftIndex <> -1 Then
                 With CurrentRoster.Days(dtStart.AddDays(iDayIndex)).Shifts(iShiftIndex)
                     For iSplitIndex = 0 To .Splits.Count - 1 Step 1
@@ -62,7 +62,7 @@ Partial Friend Class RosterEditor
         'build a list of staff who can take these shifts
         For iEmpIndex = 0 To GetStaffCount(_comodFiles.StaffAPI.Items) - 1 Step 1
             ' This skips the source employee and anyone with a termination date set.
-            If GetStaffCode3(_comodFiles.StaffAPI.Items(iEmpIndex)) <> _comodFiles.StaffAPI.Items(iStaffIndex).Code AndAlso _comodFiles.StaffAPI.Items(iEmpIndex).TerminationDate.Set = False Then
+            If GetStaffCode(_comodFiles.StaffAPI.Items(iEmpIndex)) <> _comodFiles.StaffAPI.Items(iStaffIndex).Code AndAlso _comodFiles.StaffAPI.Items(iEmpIndex).TerminationDate.Set = False Then
                 lstStaffDeps = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.GetDepartments(_comodFiles.StaffAPI.Items(iEmpIndex), Cloud.Session.modSession.Username)
                 bDepartmentsOk = True
                 ' The candidate must belong to every department the source works in. If the source
@@ -78,7 +78,7 @@ Partial Friend Class RosterEditor
                     ' start date.
                     oPayGroup = CType(GetGroupAt(_comodFiles.Groups, Now), clGroups.clPayGroup)
                     bRolesOk = True
-                    For iRoleIndex = 0 To GetStringListCount10(lstRoles) - 1 Step 1
+                    For iRoleIndex = 0 To GetStringListCount(lstRoles) - 1 Step 1
                         ' A role is accepted if the candidate's pay group has it or if a site
                         ' allowance has the same name. One unmatched role rejects the candidate.
                         If oPayGroup.IndexOfRole(lstRoles(iRoleIndex), _comodFiles.StaffAPI.Items(iEmpIndex).PayGroup) = -1 Then
@@ -97,8 +97,8 @@ Partial Friend Class RosterEditor
                         End If
                     Next
                     bQualsOk = True
-                    If GetStringListCount10(lstQuals) > 0 Then
-                        For iStaffQualIndex = 0 To GetStringListCount10(lstQuals) - 1 Step 1
+                    If GetStringListCount(lstQuals) > 0 Then
+                        For iStaffQualIndex = 0 To GetStringListCount(lstQuals) - 1 Step 1
                             ' Qualifications are read from the candidate's site info for the
                             ' signed-in user. Every collected qualification must be present.
                             If _comodFiles.StaffAPI.Items(iEmpIndex).SiteInfo(Cloud.Session.modSession.Username).Qualifications.ContainsKey(lstQuals(iStaffQualIndex)) = False Then
@@ -110,14 +110,14 @@ Partial Friend Class RosterEditor
                     If bDepartmentsOk = True AndAlso bRolesOk = True AndAlso bQualsOk = True Then
                         ' Keyed by staff code, so the choices are sorted by code. Adding a code
                         ' that is already present throws.
-                        lstEmployees.Add(GetStaffCode3(_comodFiles.StaffAPI.Items(iEmpIndex)), StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(Cloud.Session.modSession.Username, _comodFiles.StaffAPI.Items(iEmpIndex), Not _comodFiles.LocOpts.ShowSurnameLast, True, _comodMain.UsingXero(False), IsPayrollMode3(), False, False, False, False))
+                        lstEmployees.Add(GetStaffCode(_comodFiles.StaffAPI.Items(iEmpIndex)), StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(Cloud.Session.modSession.Username, _comodFiles.StaffAPI.Items(iEmpIndex), Not _comodFiles.LocOpts.ShowSurnameLast, True, _comodMain.UsingXero(False), IsPayrollMode(), False, False, False, False))
                     End If
                 End If
             End If
         Next
 
         selectEmp = New frmNewLookSelectEmployee(scrDays(False), lstEmployees)
-        If ShowFormDialogOwned2(selectEmp, Me) = DialogResult.Yes Then
+        If ShowFormDialogOwned(selectEmp, Me) = DialogResult.Yes Then
             If _comodFiles.GarviDex.FortnightlyRoster = True Then
                 iLastCopyDay = 13
             Else

@@ -27,12 +27,12 @@ Partial Class RosterEditor
         MyBase.New()
 
         'This call is required by the Windows Form Designer.
-        InitializeComponent6()
+        InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call.
         Me.MaximumSize = Size.Empty
 
-        ' This runs after InitializeComponent6 so that the designer-built controls exist before
+        ' This runs after InitializeComponent so that the designer-built controls exist before
         ' they are swapped for the restyled ones.
         ControlHelpers.ReplaceControl(lblDailyHours, nlbHoursRostered)
         ControlHelpers.ReplaceControl(lblDailyCost, nlbCost)

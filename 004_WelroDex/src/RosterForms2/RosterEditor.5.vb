@@ -31,14 +31,14 @@ Namespace RosterForms2
             ' Dark mode gives the notes box the background colour with white text; otherwise it is
             ' white with black text.
             If (_comodMain.UseRebrandDarkMode()) Then
-                SetControlForeColour(GetDailyNotesLabel2(Me), GetWhiteColour())
+                SetControlForeColour(GetDailyNotesLabel(Me), GetWhiteColour())
 
                 ntbDailyNotes.BackColor = modNewLookColours.REBRAND_BG
                 ntbDailyNotes.ForeColor = Color.White
             Else
-                nlbDailyNotes.ForeColor = GetBlackColour2()
-                CType(GetDailyNotesBox2(Me), WelroDex.NewTextBox).BackColor = GetWhiteColour()
-                SetTextForeColour(ntbDailyNotes, GetBlackColour2())
+                nlbDailyNotes.ForeColor = GetBlackColour()
+                CType(GetDailyNotesBox(Me), WelroDex.NewTextBox).BackColor = GetWhiteColour()
+                SetTextForeColour(ntbDailyNotes, GetBlackColour())
             End If
 
             RefreshControl(scrDays)
@@ -148,11 +148,11 @@ Namespace RosterForms2
             ' Templates relabel the template button; normal rosters show the delete button; any
             ' other roster type hides it.
             If (App.RosterHelpers.RosterType = modEnums.enumRosterType.TEMPLATE) Then
-                SetButtonText79(GetTemplateButton(Me), GetObjectByIndex(963380))
-                SetControlVisible32(GetTemplateButton(Me), True)
+                SetButtonText(GetTemplateButton(Me), GetObjectByIndex(963380))
+                SetControlVisible(GetTemplateButton(Me), True)
             ElseIf (App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER) Then
-                SetButtonText79(GetTemplateButton(Me), StringTable.StringTable.GetMessageText(997576))
-                SetControlVisible32(btnDelete, True)
+                SetButtonText(GetTemplateButton(Me), StringTable.StringTable.GetMessageText(997576))
+                SetControlVisible(btnDelete, True)
             Else
                 btnDelete.Visible = False
             End If
@@ -175,8 +175,8 @@ Namespace RosterForms2
 
             ' The published label applies only to normal rosters, and its wording depends on
             ' whether every day is published.
-            SetControlVisible32(lblPublished, App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER)
-            SetLabelText48(lblPublished, GetObjectByIndex(777554) & If(AreAllDaysPublished(), StringTable.StringTable.GetMessageText(777620), GetObjectByIndex(777580)))
+            SetControlVisible(lblPublished, App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER)
+            SetLabelText(lblPublished, GetObjectByIndex(777554) & If(AreAllDaysPublished(), StringTable.StringTable.GetMessageText(777620), GetObjectByIndex(777580)))
 
             ' This message comes after loading, so a user without edit rights still sees the
             ' roster, in read-only form.

@@ -224,7 +224,7 @@ Partial Friend Class RosterEditor
         ' this site's availability.
         Call _comodSerialise.ReadAvailability(Me.FindForm, False, False, True)
 
-        xClRoster = ConvertRosterForPrinting2(dLogDate, xRoster)
+        xClRoster = ConvertRosterForPrinting(dLogDate, xRoster)
 
         App.RosterHelpers.RosterEntries.Add(New App.RosterHelpers.RosterEntry(xItem, xClRoster, _comodFiles.Avail, xSingleStaff))
 

@@ -63,7 +63,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor).nbtnClearDay
     End Function
 
-    Friend Shared Function GetFirstTabPage2(ByVal target As Object) As Object
+    Friend Shared Function GetFirstTabPage(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor)._TabPage1
     End Function
 
@@ -99,7 +99,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, Control).FindForm()
     End Function
 
-    Friend Shared Function GetControlTextColour2() As Color
+    Friend Shared Function GetControlTextColour() As Color
         Return SystemColors.ControlText
     End Function
 
@@ -207,7 +207,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(items, ComboBox.ObjectCollection).IndexOf(item)
     End Function
 
-    Friend Shared Function ShowFormDialogOwned2(ByVal form As Object, ByVal owner As Object) As DialogResult
+    Friend Shared Function ShowFormDialogOwned(ByVal form As Object, ByVal owner As Object) As DialogResult
         Return DirectCast(form, Form).ShowDialog(DirectCast(owner, IWin32Window))
     End Function
 

@@ -280,7 +280,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor).updChildrenPerDay
     End Function
 
-    Friend Shared Function GetClearDayButton2(ByVal target As Object) As Object
+    Friend Shared Function GetClearDayButton(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).nbtnClearDay
     End Function
 
@@ -288,7 +288,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor).nbClose
     End Function
 
-    Friend Shared Function GetCommandsGroup3(ByVal target As Object) As Object
+    Friend Shared Function GetCommandsGroup(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).grpCommands
     End Function
 
@@ -320,15 +320,15 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor)._lblDailyHoursHeading
     End Function
 
-    Friend Shared Function GetDailyHoursLabel6(ByVal target As Object) As Object
+    Friend Shared Function GetDailyHoursLabel(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).lblDailyHours
     End Function
 
-    Friend Shared Function GetDailyNotesBox2(ByVal target As Object) As Object
+    Friend Shared Function GetDailyNotesBox(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).ntbDailyNotes
     End Function
 
-    Friend Shared Function GetDailyNotesLabel2(ByVal target As Object) As Object
+    Friend Shared Function GetDailyNotesLabel(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).lblDailyNotes
     End Function
 
@@ -336,7 +336,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor).ntbDailyNotes
     End Function
 
-    Friend Shared Function GetDayGroup2(ByVal target As Object) As Object
+    Friend Shared Function GetDayGroup(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).grpDay
     End Function
 
@@ -416,7 +416,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor).cboSort
     End Function
 
-    Friend Shared Function GetStaffCode3(ByVal target As Object) As Object
+    Friend Shared Function GetStaffCode(ByVal target As Object) As Object
         Return DirectCast(target, Core.StaffListItem).OldStaffCode
     End Function
 
@@ -424,7 +424,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, Core.APICustomMongoList(Of Core.StaffListItem)).Count
     End Function
 
-    Friend Shared Function GetStringListCount10(ByVal target As Object) As Integer
+    Friend Shared Function GetStringListCount(ByVal target As Object) As Integer
         Return Global.WelroDex.frmSMSSend.GetStringListCount(target)
     End Function
 
@@ -440,7 +440,7 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor).nbtUndo
     End Function
 
-    Friend Shared Function IsPayrollMode3() As Boolean
+    Friend Shared Function IsPayrollMode() As Boolean
         Return Global.Availability.Dialogs.AvailabilityForm.IsPayrollMode()
     End Function
 
@@ -448,11 +448,11 @@ Partial Friend Class RosterEditor
         DirectCast(target, RosterEditor).nbtAdd = DirectCast(value, WelroDex.NewButton)
     End Sub
 
-    Friend Shared Sub SetButtonText79(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetButtonText(ByVal target As Object, ByVal value As Object)
         Global.WelroDex.frmLorvoNoConfig.SetButtonText(target, value)
     End Sub
 
-    Friend Shared Sub SetChildCountLabel2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetChildCountLabel(ByVal target As Object, ByVal value As Object)
         DirectCast(target, RosterEditor).nllblChildCount = DirectCast(value, WelroDex.NewLabel)
     End Sub
 
@@ -460,7 +460,7 @@ Partial Friend Class RosterEditor
         DirectCast(target, RosterEditor).nlnudChildCount = DirectCast(value, WelroDex.NewNumericUpDown)
     End Sub
 
-    Friend Shared Sub SetClearDayButton2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetClearDayButton(ByVal target As Object, ByVal value As Object)
         DirectCast(target, RosterEditor).nbtnClearDay = DirectCast(value, WelroDex.NewButton)
     End Sub
 
@@ -472,11 +472,11 @@ Partial Friend Class RosterEditor
         DirectCast(target, WelroDex.NewCombo).Text = DirectCast(value, String)
     End Sub
 
-    Friend Shared Sub SetControlAnchor23(ByVal control As Object, ByVal anchor As AnchorStyles)
+    Friend Shared Sub SetControlAnchor(ByVal control As Object, ByVal anchor As AnchorStyles)
         Global.WelroDex.Xero.modXero.SetControlAnchor(control, anchor)
     End Sub
 
-    Friend Shared Sub SetControlDock13(ByVal target As Object, ByVal value As DockStyle)
+    Friend Shared Sub SetControlDock(ByVal target As Object, ByVal value As DockStyle)
         Global.WelroDex.frmMultiSiteTimeSheets.SetControlDock(target, value)
     End Sub
 
@@ -484,19 +484,19 @@ Partial Friend Class RosterEditor
         DirectCast(target, Control).MinimumSize = value
     End Sub
 
-    Friend Shared Sub SetControlName95(ByVal control As Object, ByVal value As Object)
+    Friend Shared Sub SetControlName(ByVal control As Object, ByVal value As Object)
         Global.WelroDex.frmImportAccruals.SetControlName(control, value)
     End Sub
 
-    Friend Shared Sub SetControlSize33(ByVal target As Object, ByVal value As Size)
+    Friend Shared Sub SetControlSize(ByVal target As Object, ByVal value As Size)
         Global.App.RosterSelection.DayGroupForm.SetControlSize(target, value)
     End Sub
 
-    Friend Shared Sub SetControlTabIndex22(ByVal target As Object, ByVal value As Integer)
+    Friend Shared Sub SetControlTabIndex(ByVal target As Object, ByVal value As Integer)
         Global.App.RosterSelection.DayGroupForm.SetControlTabIndex(target, value)
     End Sub
 
-    Friend Shared Sub SetControlVisible32(ByVal control As Object, ByVal visible As Boolean)
+    Friend Shared Sub SetControlVisible(ByVal control As Object, ByVal visible As Boolean)
         Global.Availability.Dialogs.AvailabilityForm.SetControlVisible(control, visible)
     End Sub
 
@@ -508,7 +508,7 @@ Partial Friend Class RosterEditor
         DirectCast(target, RosterEditor).nlbCost = DirectCast(value, WelroDex.NewLabel)
     End Sub
 
-    Friend Shared Sub SetDailyNotesBox2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetDailyNotesBox(ByVal target As Object, ByVal value As Object)
         DirectCast(target, RosterEditor).ntbDailyNotes = DirectCast(value, WelroDex.NewTextBox)
     End Sub
 
@@ -524,11 +524,11 @@ Partial Friend Class RosterEditor
         DirectCast(target, RosterEditor).nlbHoursRostered = DirectCast(value, WelroDex.NewLabel)
     End Sub
 
-    Friend Shared Sub SetLabelAutoSize36(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetLabelAutoSize(ByVal target As Object, ByVal value As Boolean)
         Global.WelroDex.frmLorvoNoConfig.SetLabelAutoSize(target, value)
     End Sub
 
-    Friend Shared Sub SetLabelText48(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetLabelText(ByVal target As Object, ByVal value As Object)
         Global.WelroDex.frmLorvoNoConfig.SetLabelText(target, value)
     End Sub
 
@@ -548,7 +548,7 @@ Partial Friend Class RosterEditor
         DirectCast(target, WelroDex.NewNumericUpDown).Font = DirectCast(value, Font)
     End Sub
 
-    Friend Shared Sub SetNumericMaximum2(ByVal target As Object, ByVal value As Decimal)
+    Friend Shared Sub SetNumericMaximum(ByVal target As Object, ByVal value As Decimal)
         DirectCast(target, WelroDex.NewNumericUpDown).Maximum = value
     End Sub
 
@@ -608,7 +608,7 @@ Partial Friend Class RosterEditor
         Return Global.RosterPrinting2.RosterPrintHelper.FindStaffIndex(staffEntries, code, IncludeTerminated)
     End Function
 
-    Friend Shared Function GetBlackColour2() As Color
+    Friend Shared Function GetBlackColour() As Color
         Return Color.Black
     End Function
 
@@ -624,7 +624,7 @@ Partial Friend Class RosterEditor
         Return Color.White
     End Function
 
-    Friend Shared Function ConvertRosterForPrinting2(ByVal startDate As Date, ByVal roster As Object) As Object
+    Friend Shared Function ConvertRosterForPrinting(ByVal startDate As Date, ByVal roster As Object) As Object
         Return Global.WelroDex.RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(startDate, DirectCast(roster, ObsaTo.Core.Roster))
     End Function
 

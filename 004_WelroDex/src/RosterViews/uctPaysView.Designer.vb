@@ -4,11 +4,11 @@ Partial Friend Class uctPaysNewLook
 
     Public Sub New()
         MyBase.New()
-        InitializeComponent2()
+        InitializeComponent()
     End Sub
 
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub InitializeComponent2()
+    Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(uctPaysNewLook))
         Me.pnlMain = New System.Windows.Forms.Panel()
         Me.Label6 = New System.Windows.Forms.Label()

@@ -29,7 +29,7 @@ Partial Friend Class DayGroupForm
         oldControl = btnSelectAll
         newControl = CType(GetRosterSelectAllButton(Me), Control)
         ControlHelpers.ReplaceControl(oldControl, newControl)
-        SetSelectAllButton2(Me, newControl)
+        SetSelectAllButton(Me, newControl)
         btnSelectAll = CType(oldControl, Button)
 
         ControlHelpers.ReplaceControl(btnClearAll, nlbtnClearAll)
@@ -38,7 +38,7 @@ Partial Friend Class DayGroupForm
         oldControl = chkDay_0
         newControl = CType(GetDay0CheckBox(Me), Control)
         ControlHelpers.ReplaceControl(oldControl, newControl)
-        SetDay0CheckBox2(Me, newControl)
+        SetDay0CheckBox(Me, newControl)
         chkDay_0 = CType(oldControl, CheckBox)
 
         ControlHelpers.ReplaceControl(chkDay_1, DayCheck1)
@@ -91,7 +91,7 @@ Partial Friend Class DayGroupForm
             ' A department is listed when restriction is off, the user is a system engineer, the
             ' user has no accessible departments (an empty list means all), or the name is in the
             ' user's list.
-            If Not GetRestrictDepartments2(_comodFiles.Access) _
+            If Not GetRestrictDepartments(_comodFiles.Access) _
                 OrElse GetIsSystemEngineer(_comodFiles.Access) _
                 OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Count = 0 _
                 OrElse _comodFiles.Access.Users(_comodFiles.Access.LoggedInUserIndex).AccessibleDepartments.Contains(deptName) Then
@@ -154,11 +154,11 @@ Partial Friend Class DayGroupForm
         CType(form, DayGroupForm).nlChkcopyNames = CType(value, WelroDex.NewCheckBox)
     End Sub
 
-    Friend Shared Sub SetDaysGroup2(ByVal form As Object, ByVal value As Object)
+    Friend Shared Sub SetDaysGroup(ByVal form As Object, ByVal value As Object)
         CType(form, DayGroupForm).nlgrpDays = CType(value, GroupBox)
     End Sub
 
-    Friend Shared Sub SetClearAllButton2(ByVal form As Object, ByVal value As Object)
+    Friend Shared Sub SetClearAllButton(ByVal form As Object, ByVal value As Object)
         CType(form, DayGroupForm).nlbtnClearAll = CType(value, WelroDex.NewButton)
     End Sub
 

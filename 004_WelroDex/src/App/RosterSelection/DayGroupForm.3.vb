@@ -7,7 +7,7 @@ Partial Class DayGroupForm
     ''' InvalidCastException, and a Nothing target throws NullReferenceException on the member
     ''' access. Getters return Object, so callers must cast the result back.
     ''' </summary>
-    Friend Shared Sub SetDay3CheckBox2(target As Object, value As Object)
+    Friend Shared Sub SetDay3CheckBox(target As Object, value As Object)
         DirectCast(target, DayGroupForm).DayCheck3 = DirectCast(value, WelroDex.NewCheckBox)
     End Sub
 
@@ -19,14 +19,14 @@ Partial Class DayGroupForm
         DirectCast(target, DayGroupForm).DayCheck1 = DirectCast(value, WelroDex.NewCheckBox)
     End Sub
 
-    Friend Shared Sub SetDay0CheckBox2(target As Object, value As Object)
+    Friend Shared Sub SetDay0CheckBox(target As Object, value As Object)
         DirectCast(target, DayGroupForm).DayCheck0 = DirectCast(value, WelroDex.NewCheckBox)
     End Sub
 
     ''' <summary>
     ''' The value must be a Label; DirectCast fails on any other control type.
     ''' </summary>
-    Friend Shared Sub SetDeptLabel2(target As Object, value As Object)
+    Friend Shared Sub SetDeptLabel(target As Object, value As Object)
         DirectCast(target, DayGroupForm).nllbDept = DirectCast(value, Label)
     End Sub
 
@@ -34,7 +34,7 @@ Partial Class DayGroupForm
         DirectCast(target, DayGroupForm).OkButton = DirectCast(value, WelroDex.NewButton)
     End Sub
 
-    Friend Shared Sub SetCancelButton23(target As Object, value As Object)
+    Friend Shared Sub SetCancelButton(target As Object, value As Object)
         DirectCast(target, DayGroupForm).nlbtnCancel = DirectCast(value, WelroDex.NewButton)
     End Sub
 
@@ -55,7 +55,7 @@ Partial Class DayGroupForm
         DirectCast(target, Control).SuspendLayout()
     End Sub
 
-    Friend Shared Function GetDaysGroup2(target As Object) As Object
+    Friend Shared Function GetDaysGroup(target As Object) As Object
         Return DirectCast(target, DayGroupForm).nlgrpDays
     End Function
 
@@ -344,7 +344,7 @@ Partial Class DayGroupForm
     ''' Adding a control that already has a parent removes it from that parent first, so a control
     ''' belongs to only one collection at a time.
     ''' </summary>
-    Friend Shared Sub AddControlToCollection10(target As Object, value As Object)
+    Friend Shared Sub AddControlToCollection(target As Object, value As Object)
         DirectCast(target, Control.ControlCollection).Add(DirectCast(value, Control))
     End Sub
 
@@ -356,11 +356,11 @@ Partial Class DayGroupForm
         DirectCast(target, Control).Font = DirectCast(value, Font)
     End Sub
 
-    Friend Shared Sub SetControlName93(target As Object, value As Object)
+    Friend Shared Sub SetControlName(target As Object, value As Object)
         DirectCast(target, Control).Name = DirectCast(value, String)
     End Sub
 
-    Friend Shared Sub SetGroupText3(target As Object, value As Object)
+    Friend Shared Sub SetGroupText(target As Object, value As Object)
         DirectCast(target, GroupBox).Text = DirectCast(value, String)
     End Sub
 
@@ -388,7 +388,7 @@ Partial Class DayGroupForm
         DirectCast(target, Control).Padding = value
     End Sub
 
-    Friend Shared Sub SetButtonText78(target As Object, value As Object)
+    Friend Shared Sub SetButtonText(target As Object, value As Object)
         DirectCast(target, ButtonBase).Text = DirectCast(value, String)
     End Sub
 
@@ -451,11 +451,11 @@ Partial Class DayGroupForm
         Return DirectCast(target, DayGroupForm).nlcboDept
     End Function
 
-    Friend Shared Function GetDeptLabel3(target As Object) As Object
+    Friend Shared Function GetDeptLabel(target As Object) As Object
         Return DirectCast(target, DayGroupForm).nllbDept
     End Function
 
-    Friend Shared Function GetClearAllButton4(target As Object) As Object
+    Friend Shared Function GetClearAllButton(target As Object) As Object
         Return DirectCast(target, DayGroupForm).nlbtnClearAll
     End Function
 
@@ -479,7 +479,7 @@ Partial Class DayGroupForm
         Return DirectCast(target, WelroDex.clAccess).IsSystemEngineer
     End Function
 
-    Friend Shared Function GetRestrictDepartments2(ByVal target As Object) As Boolean
+    Friend Shared Function GetRestrictDepartments(ByVal target As Object) As Boolean
         Return DirectCast(target, WelroDex.clAccess).RestrictDepartments
     End Function
 
@@ -495,7 +495,7 @@ Partial Class DayGroupForm
         DirectCast(target, DayGroupForm).chkDay_5 = DirectCast(value, CheckBox)
     End Sub
 
-    Friend Shared Sub SetSelectAllButton2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub SetSelectAllButton(ByVal target As Object, ByVal value As Object)
         DirectCast(target, DayGroupForm).nlbtnSelectAll = DirectCast(value, WelroDex.NewButton)
     End Sub
 
