@@ -40,7 +40,7 @@ Partial Module AccrualComparers
         'move through the chosen sites
         Dim linc As Integer
         Dim ldteDate As Date
-        Dim lblnTwoWeeks As Boolean
+        Dim lblnOneWeek As Boolean
         Dim lSection As clPrintData.SectionDetail
         Dim lTotSection As clPrintData.SectionDetail
         Dim lrowheading As clPrintData.HeadingRowDetail
@@ -67,13 +67,13 @@ Partial Module AccrualComparers
 
             'if we're doing a fortnightly TS then just display the one date otherwise use both dates
             ldteDate = IIf(GarviDex.FortnightlyTimesheet AndAlso (Not GarviDex.Sites(nSiteID).ProcessWeekly), adtDateTo, dtDateTo)
-            ' Despite the name, True gives a 7-day span (days 0-6) and False a 14-day span (days
+            ' True gives a 7-day span (days 0-6) and False a 14-day span (days
             ' 0-13). So a period starting on day 1 ends on day 7 or day 14.
-            lblnTwoWeeks = (Not GarviDex.FortnightlyTimesheet)
+            lblnOneWeek = (Not GarviDex.FortnightlyTimesheet)
 
             'Monday - Sunday in every week processing a weekly timesheet
             If GarviDex.Sites(nSiteID).ProcessWeekly = True Then
-                lblnTwoWeeks = True
+                lblnOneWeek = True
             End If
 
             clData3 = New clSubmitted
@@ -91,10 +91,10 @@ Partial Module AccrualComparers
             clData4 = Nothing
             clData3 = ConvertToclSubmittedForPrinting(ldteDate, oTimesheet, True, clData4)
 
-            lSection = New clPrintData.SectionDetail(StringTable.StringTable.GetMessageText(520102) & GarviDex.Sites(nSiteID).FullSiteName & StringTable.StringTable.GetMessageText(126568) & Format(ldteDate, StringTable.StringTable.GetMessageText(22826)) & StringTable.StringTable.GetMessageText(63582) & Format(IIf(lblnTwoWeeks = True, ldteDate.AddDays(6), ldteDate.AddDays(13)), StringTable.StringTable.GetMessageText(22826)), _
+            lSection = New clPrintData.SectionDetail(StringTable.StringTable.GetMessageText(520102) & GarviDex.Sites(nSiteID).FullSiteName & StringTable.StringTable.GetMessageText(126568) & Format(ldteDate, StringTable.StringTable.GetMessageText(22826)) & StringTable.StringTable.GetMessageText(63582) & Format(IIf(lblnOneWeek = True, ldteDate.AddDays(6), ldteDate.AddDays(13)), StringTable.StringTable.GetMessageText(22826)), _
                                                      10, 20, 100, False) 'add each site
 
-            lTotSection = New clPrintData.SectionDetail(StringTable.StringTable.GetMessageText(520148) & GarviDex.Sites(nSiteID).FullSiteName & StringTable.StringTable.GetMessageText(126568) & Format(ldteDate, StringTable.StringTable.GetMessageText(22826)) & StringTable.StringTable.GetMessageText(63582) & Format(IIf(lblnTwoWeeks = True, ldteDate.AddDays(6), ldteDate.AddDays(13)), StringTable.StringTable.GetMessageText(22826)), _
+            lTotSection = New clPrintData.SectionDetail(StringTable.StringTable.GetMessageText(520148) & GarviDex.Sites(nSiteID).FullSiteName & StringTable.StringTable.GetMessageText(126568) & Format(ldteDate, StringTable.StringTable.GetMessageText(22826)) & StringTable.StringTable.GetMessageText(63582) & Format(IIf(lblnOneWeek = True, ldteDate.AddDays(6), ldteDate.AddDays(13)), StringTable.StringTable.GetMessageText(22826)), _
                                                         10, 20, 100, False) 'Totals Section
 
             lrowheading = New clPrintData.HeadingRowDetail(40, modPrint.enumTextAlignment.MiddleCentre, 10, FontStyle.Bold, False)
@@ -181,7 +181,7 @@ Partial Module AccrualComparers
                 End If
 
                 'irregularly paid until
-                For y As Integer = 0 To CInt(IIf(lblnTwoWeeks, 6, 13))
+                For y As Integer = 0 To CInt(IIf(lblnOneWeek, 6, 13))
 
                     ' Days must hold at least 7 entries, or 14 for a two-week span.
                     For ip = 0 To clData3.Rows(x).Days(y).PaidSplits.Count - 1

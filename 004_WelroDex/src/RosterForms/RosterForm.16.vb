@@ -10,7 +10,7 @@ Namespace RosterForms
         ''' after the user confirms. With a partial department selection, only the selected
         ''' departments' splits are removed; files and finalised entries stay.
         ''' </summary>
-        Private Sub SaveRoster2(ByVal sender As Object, ByVal e As EventArgs) Handles btnDelete.Click
+        Private Sub OnDeleteClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnDelete.Click
             Dim message As String
             Dim filePattern As String
             Dim index As Integer

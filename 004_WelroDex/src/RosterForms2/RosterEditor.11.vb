@@ -75,23 +75,22 @@ Namespace RosterForms2
         End Sub
 
         Private Sub UpdateDeleteButton()
-            Dim iItemsChecked As Integer
+            Dim iDepartmentsListed As Integer
 
             ' A hidden picker leaves the button text as it was.
             If Me.cboDepartments.Visible = False Then Exit Sub
 
-            ' Despite its name, iItemsChecked holds the number of listed departments, not ticked
-            ' ones; the entry for message 211430 is taken off so it compares with the department
-            ' count.
-            iItemsChecked = Me.cboDepartments.Items.Count
+            ' iDepartmentsListed holds the number of listed departments, not ticked ones; the
+            ' entry for message 211430 is taken off so it compares with the department count.
+            iDepartmentsListed = Me.cboDepartments.Items.Count
             If Me.cboDepartments.Items.Contains(StringTable.StringTable.GetMessageText(211430)) Then
-                iItemsChecked = iItemsChecked - 1
+                iDepartmentsListed = iDepartmentsListed - 1
             End If
 
             ' With every department listed, a non-empty filter of a different size gives the
             ' 998218 text. For example, with 5 departments listed and an empty filter, the button
             ' reads "Delete Schedule" or "Clear Template".
-            If iItemsChecked = _comodFiles.Depts.Items.Count Then
+            If iDepartmentsListed = _comodFiles.Depts.Items.Count Then
                 If Me.cboDepartments.Items.Count <> msNewDepartmentFilter.Count Then
                     If msNewDepartmentFilter.Count <> 0 Then
                         Me.btnDelete.Text = StringTable.StringTable.GetMessageText(998218)

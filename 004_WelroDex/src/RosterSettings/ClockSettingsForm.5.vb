@@ -6,10 +6,10 @@ Partial Friend Class ClockSettingsForm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Despite its name, this runs when the show-yesterday box changes. The picker is enabled only
+    ''' Runs when the show-yesterday box changes. The picker is enabled only
     ''' while that box is ticked.
     ''' </summary>
-    Private Sub OnSaveClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowYesterday.CheckedChanged
+    Private Sub OnShowYesterdayChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowYesterday.CheckedChanged
         SetControlEnabled(GetYesterdaysEodBeforePicker(Me), IsChecked(GetShowYesterdayCheck(Me)))
     End Sub
 

@@ -31,7 +31,7 @@ Partial Class StaffListForm
 
     End Sub
 
-    Private Sub OnStaffFormLoad(sender As System.Object, e As System.EventArgs) Handles btnDelete.Click
+    Private Sub OnDeleteClick(sender As System.Object, e As System.EventArgs) Handles btnDelete.Click
 
         Dim garviDexStaffCode As String
 

@@ -120,7 +120,7 @@ Partial Friend Class PrintOptionsForm
 		Call Me.Close()
 	End Sub
 
-	Private Sub OnFormLoad2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPreview.Click
+	Private Sub OnPreviewClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPreview.Click
 	Dim PP As Form
 
 		'a printer is needed
