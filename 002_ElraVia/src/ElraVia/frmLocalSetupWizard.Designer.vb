@@ -19,9 +19,9 @@ Partial Public Class frmLocalSetupWizard
     Private components As System.ComponentModel.IContainer
 
     ' Set by the constructor before InitializeComponent: Cancelled stays True unless the wizard is
-    ' finished, nNature is the page shown (1 the setup page, 2 the submit page).
+    ' finished, nWizardPage is the page shown (1 the setup page, 2 the submit page).
     Friend Cancelled As Boolean
-    Friend nNature As Integer
+    Friend nWizardPage As Integer
     Friend cLoword As Integer
     Friend nCountdownSeconds As Integer
 
@@ -171,12 +171,12 @@ Partial Public Class frmLocalSetupWizard
     End Sub
 
     ''' <summary>
-    ''' Shows the wizard page that nNature names: 1 the setup (password) page, 2 the submit page,
+    ''' Shows the wizard page that nWizardPage names: 1 the setup (password) page, 2 the submit page,
     ''' whose Submit button the constructor has enabled by then.
     ''' </summary>
     Private Sub SetupWizardPages()
-        pnlSetupPage.Visible = (nNature = 1)
-        pnlSubmitPage.Visible = (nNature = 2)
+        pnlSetupPage.Visible = (nWizardPage = 1)
+        pnlSubmitPage.Visible = (nWizardPage = 2)
         btnSubmitNow.Visible = btnSubmitNow.Enabled
     End Sub
 

@@ -9,7 +9,7 @@ Partial Public Class frmLocalSetupWizard
         ' while the controls are being built. Cancelled stays True unless later code clears it, so
         ' closing the form early reads as cancelled.
         Me.Cancelled = True
-        Me.nNature = 1
+        Me.nWizardPage = 1
         cLoword = -1
         nCountdownSeconds = 75
 
@@ -19,14 +19,14 @@ Partial Public Class frmLocalSetupWizard
         ' Add any initialization after the InitializeComponent() call.
 
         If ShowSubmitScreen = True Then     'SHOWN
-            ' This overrides the nNature of 1 set above, but only when the submit screen is
+            ' This overrides the nWizardPage of 1 set above, but only when the submit screen is
             ' requested.
-            Me.nNature = 2
+            Me.nWizardPage = 2
             btnSubmitNow.Enabled = True
             btnNext.Text = ""
         End If
 
-        ' SetupWizardPages runs after nNature and the submit buttons have their final values, so
+        ' SetupWizardPages runs after nWizardPage and the submit buttons have their final values, so
         ' whatever it reads from them already reflects ShowSubmitScreen.
         SetupWizardPages()
 

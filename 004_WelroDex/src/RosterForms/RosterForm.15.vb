@@ -4,27 +4,27 @@ Namespace RosterForms
 Partial Friend Class RosterForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleKeyDown(ByVal a As Object, ByVal b As System.Windows.Forms.KeyEventArgs)
+    Private Sub HandleKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
         ' F1 exits early so no other shortcut also fires.
-        If b.KeyCode = Keys.F1 Then
-            b.Handled = True : StartVideoAssistant() : Exit Sub
+        If e.KeyCode = Keys.F1 Then
+            e.Handled = True : StartVideoAssistant() : Exit Sub
         End If
 
         ' Modifiers must equal Control exactly, so Ctrl+Shift+Z does not match.
-        If IsRadioChecked(GetScheduleRadio(Me)) AndAlso GetKeyCode(b) = Keys.Z AndAlso GetKeyModifiers(b) = Keys.Control Then
-            OnUndoRedoClick(GetObjectValueCopy(a), b) : Exit Sub
-        ElseIf IsRadioChecked(GetScheduleRadio(Me)) AndAlso b.KeyCode = Keys.Y AndAlso GetKeyModifiers(b) = Keys.Control Then
-            OnRestoreAutoSaveClick(a, b) : Exit Sub
+        If IsRadioChecked(GetScheduleRadio(Me)) AndAlso GetKeyCode(e) = Keys.Z AndAlso GetKeyModifiers(e) = Keys.Control Then
+            OnUndoRedoClick(GetObjectValueCopy(sender), e) : Exit Sub
+        ElseIf IsRadioChecked(GetScheduleRadio(Me)) AndAlso e.KeyCode = Keys.Y AndAlso GetKeyModifiers(e) = Keys.Control Then
+            OnRestoreAutoSaveClick(sender, e) : Exit Sub
         End If
 
-        If IsRadioChecked(radRoster) AndAlso b.KeyCode = Keys.P AndAlso b.Modifiers = Keys.Control Then
-            OnViewRadioChanged(a, b)
+        If IsRadioChecked(radRoster) AndAlso e.KeyCode = Keys.P AndAlso e.Modifiers = Keys.Control Then
+            OnViewRadioChanged(sender, e)
         End If
 
     End Sub
 
-    Private Sub HandleLoad(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub HandleLoad(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Call NoOperation()
         ' Without a welcome control there is nothing to refresh.
@@ -38,11 +38,11 @@ Partial Friend Class RosterForm
 
     End Sub
 
-    Private Sub ApplySelectedSort(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub ApplySelectedSort(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        Dim c As String = cboSort.Text
+        Dim sortText As String = cboSort.Text
         ' Exact string match; if two resources share a text, only the first case runs.
-        Select Case c
+        Select Case sortText
             Case CStr(LoadResourceString(25432))
                 Call SortTabControl(GetFormInstance(Me), modEnums.enmRosterSort.SURNAME_OR_DISPLAY_NAME) : DeleteRosterFile(Not App.RosterHelpers.IsReadOnly) : _isLoading = True : Call SyncRosters()
 
@@ -80,43 +80,43 @@ Partial Friend Class RosterForm
 
     End Sub
 
-    Private Function GetWeekStartText(ByVal a As Date, Optional ByVal b As Boolean = True) As String
+    Private Function GetWeekStartText(ByVal weekDate As Date, Optional ByVal appendSuffix As Boolean = True) As String
 
-        Dim d As Date = a.AddDays(0 - GetWeekStartOffset(a))
-        If b = True Then
-            GetWeekStartText = CStr(ConcatTwoStrings(FormatValue(d, LoadResourceString(12760)), StringTable.StringTable.GetMessageText(779704)))
+        Dim weekStart As Date = weekDate.AddDays(0 - GetWeekStartOffset(weekDate))
+        If appendSuffix = True Then
+            GetWeekStartText = CStr(ConcatTwoStrings(FormatValue(weekStart, LoadResourceString(12760)), StringTable.StringTable.GetMessageText(779704)))
             Exit Function
 
         End If
-        GetWeekStartText = CStr(FormatValue(d, StringTable.StringTable.GetMessageText(12760)))
+        GetWeekStartText = CStr(FormatValue(weekStart, StringTable.StringTable.GetMessageText(12760)))
 
     End Function
 
-    Public Function GetWeekStartOffset(ByVal a As Date) As Integer
+    Public Function GetWeekStartOffset(ByVal forDate As Date) As Integer
         ' Minus one makes the weekday number zero-based, with Monday as 0.
-        Dim b As Integer = GetWeekdayNumber(a, Microsoft.VisualBasic.FirstDayOfWeek.Monday) - 1
+        Dim dayIndex As Integer = GetWeekdayNumber(forDate, Microsoft.VisualBasic.FirstDayOfWeek.Monday) - 1
         ' Offset from the week start day back to the date; for example, an index of 0 and a
-        ' Wednesday with b = 2 gives 2 days back. It stays within 0 to 6 while
+        ' Wednesday with dayIndex = 2 gives 2 days back. It stays within 0 to 6 while
         ' StartingWeekDayIndex is 0 to 7.
-        Return (7 - WelroDex._comodFiles.GarviDex.StartingWeekDayIndex + b) Mod 7
+        Return (7 - WelroDex._comodFiles.GarviDex.StartingWeekDayIndex + dayIndex) Mod 7
 
     End Function
 
-    Private Function NormalizeKey(ByVal a As String) As String
+    Private Function NormalizeKey(ByVal key As String) As String
 
-        Dim b As String
-        Dim c As String
-        Dim d, e As Integer
-        b = CStr(LoadResourceString(622198)) : c = a
-        e = b.Length - 1
+        Dim removeChars As String
+        Dim result As String
+        Dim i, lastIndex As Integer
+        removeChars = CStr(LoadResourceString(622198)) : result = key
+        lastIndex = removeChars.Length - 1
         ' An empty removal set skips the loop, so the key is only lowercased.
-        For d = 0 To e
+        For i = 0 To lastIndex
             ' Each character of the resource string is removed separately. The match is
             ' case-sensitive because lowercasing happens afterwards.
-            c = CStr(ReplaceText(c, b.Substring(d, 1), ""))
+            result = CStr(ReplaceText(result, removeChars.Substring(i, 1), ""))
         Next
         ' ToLower without arguments follows the current culture.
-        NormalizeKey = c.ToLower()
+        NormalizeKey = result.ToLower()
 
     End Function
 
@@ -130,11 +130,11 @@ Partial Friend Class RosterForm
 
     End Sub
 
-    Private Sub SetSortOptionChecked(ByVal a As Boolean)
+    Private Sub SetSortOptionsVisible(ByVal visible As Boolean)
 
-        SetControlVisible(GetSortComboBox(Me), a)
-        SetControlVisible(GetRosterByEmployeeCheckBox(Me), a)
-        If a Then
+        SetControlVisible(GetSortComboBox(Me), visible)
+        SetControlVisible(GetRosterByEmployeeCheckBox(Me), visible)
+        If visible Then
             ' The date panel shows only while the by-employee box is unchecked.
             SetControlVisible(GetRosterDatePanel(Me), Not IsCheckBoxChecked(GetRosterByEmployeeCheckBox(Me)))
 

@@ -86,7 +86,7 @@ Partial Friend Class RosterEditor
     ''' This runs only in single-department mode. In multi-department mode the combo change leaves
     ''' the filter untouched.
     ''' </summary>
-    Private Sub OnDepartmentSelectionChanged(a As Object, b As EventArgs)
+    Private Sub OnDepartmentSelectionChanged(sender As Object, e As EventArgs)
 
         'Ensure General Department filter is updated to single department.
 
@@ -115,7 +115,7 @@ Partial Friend Class RosterEditor
 
 #Region " Sort "
 
-    Private Sub OnSortSelectionChanged(ByVal a As Object, ByVal b As System.EventArgs)
+    Private Sub OnSortSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim str As String
         Dim fBreakLine As Boolean
@@ -185,7 +185,7 @@ Partial Friend Class RosterEditor
 
 #Region " Copy Week "
 
-    Private Sub OnWeekActionClicked(a As Object, b As EventArgs)
+    Private Sub OnWeekActionClicked(sender As Object, e As EventArgs)
 
         Dim str As String
         Dim fCommentsOnly As Boolean

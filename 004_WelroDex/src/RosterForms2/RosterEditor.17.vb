@@ -14,15 +14,15 @@ Partial Friend Class RosterEditor
 
     End Sub
 
-    Private Sub OnDailyNotesChanged(a As Object, b As EventArgs)
+    Private Sub OnDailyNotesChanged(sender As Object, e As EventArgs)
         lblDailyNotes.Visible = ntbDailyNotes.Visible
     End Sub
 
-    Private Sub OnAddRowClicked(a As Object, b As EventArgs)
+    Private Sub OnAddRowClicked(sender As Object, e As EventArgs)
         Me.AddEmptyRow()
     End Sub
 
-    Private Sub OnSaveClicked(a As Object, b As EventArgs)
+    Private Sub OnSaveClicked(sender As Object, e As EventArgs)
         Dim response As System.Windows.Forms.DialogResult
         Dim reason As String
         Dim message As String
@@ -92,7 +92,7 @@ Partial Friend Class RosterEditor
 
     End Sub
 
-    Private Sub OnFinaliseClicked(a As Object, b As EventArgs)
+    Private Sub OnFinaliseClicked(sender As Object, e As EventArgs)
         Dim display As Boolean
         display = False
 
