@@ -74,7 +74,7 @@ Friend Partial Class RosterForm
         ' DepartmentFilter. The Contains checks keep each key from being added twice.
         If _currentRoster2.Finalised Then
             objDate = New clFinalisedRosters.Dates()
-            If RosterHelpers.RosterType = 0 Then
+            If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 objDate.RosterStartDate = RosterHelpers.RosterDate
                 If Not ContainsFinalisedDate(_comodFiles.FinalisedRosters, objDate.RosterStartDate) Then
                     _comodFiles.FinalisedRosters.Add(objDate)
@@ -91,7 +91,7 @@ Friend Partial Class RosterForm
             ' Walks backwards so RemoveDateAt does not shift entries not yet checked. It stops
             ' after the first match, so only one entry is cleared per call.
             For i = _comodFiles.FinalisedRosters.Count - 1 To 0 Step -1
-                If RosterHelpers.RosterType = 0 Then
+                If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                     If CompareDates(_comodFiles.FinalisedRosters(i).RosterStartDate, RosterHelpers.RosterDate) = 0 Then
                         RemoveDateAt(_comodFiles.FinalisedRosters, i)
                         Exit Sub

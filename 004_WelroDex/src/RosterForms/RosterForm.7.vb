@@ -36,7 +36,7 @@ Partial Friend Class RosterForm
 
             ' Timesheet data replaces the submitted roster only for roster type 0, and only when
             ' updates after confirmation are not allowed.
-            If Not _comodFiles.GarviDex.AllowRosterUpdateAfterConfirmed AndAlso App.RosterHelpers.RosterType = 0 Then
+            If Not _comodFiles.GarviDex.AllowRosterUpdateAfterConfirmed AndAlso App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
 
                 Dim bSuccess24 As Boolean
 
@@ -78,7 +78,7 @@ Partial Friend Class RosterForm
 
             _comodMain.LoadLeaveDates(App.RosterHelpers.CurrentStaff, Me, CStr(ConvertIntToString(pdWkStart.Year)), False, True)
 
-            If App.RosterHelpers.RosterType = 0 Then
+            If App.RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER Then
                 _currentRoster.RosterStartDate = App.RosterHelpers.RosterDate
                 PopulateLeave(GetFormInstance(Me))
             End If

@@ -198,7 +198,7 @@ Partial Friend Class RosterForm
 
         ' Boundary trimming applies only to roster type 0 when business hours cover a full day or
         ' more.
-        If RosterHelpers.RosterType = 0 AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
+        If RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
             loPrevDay = New ObsaTo.Core.Roster.Day()
             loNextDay = New ObsaTo.Core.Roster.Day()
             RosterBridge.GetAdjacentRosterDays(GetParentForm(Me), RosterHelpers.CurrentStaff, _comodFiles.StaffAPI, RosterHelpers.RosterDate, RosterHelpers.RosterDate.AddDays(If(_comodFiles.GarviDex.FortnightlyRoster, 13, 6)), Nothing, Nothing, Nothing, Nothing, loPrevDay, loNextDay, True)
@@ -211,7 +211,7 @@ Partial Friend Class RosterForm
             For lnBoundaryShift = 0 To _currentRoster2.Days(GetRosterStartDate(_currentRoster2)).Shifts.Count - 1
                 loShift = _currentRoster2.Days(GetRosterStartDate(_currentRoster2)).Shifts(lnBoundaryShift)
 
-                If loShift.StaffCode <> "" AndAlso RosterHelpers.RosterType = 0 AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
+                If loShift.StaffCode <> "" AndAlso RosterHelpers.RosterType = modEnums.enumRosterType.NORMAL_ROSTER AndAlso _comodMain.BusinessHoursSpanAtLeast24Hours(_comodFiles.GarviDex) Then
                     loPrevShift = GetPreviousDayInfo(GetRosterControl(Me), loShift.StaffCode, 0)
                     ' Removes time already covered by the same staff member's splits on the
                     ' adjoining days, so that hours spanning midnight are not rostered twice.

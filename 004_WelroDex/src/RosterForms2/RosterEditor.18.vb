@@ -176,7 +176,7 @@ Partial Friend Class RosterEditor
         ' A dated roster is keyed by its start date.
         If CurrentRoster.Finalised = True Then
             selectedStaffDates = New clFinalisedRosters.Dates()
-            If App.RosterHelpers.RosterType <> 0 Then
+            If App.RosterHelpers.RosterType <> modEnums.enumRosterType.NORMAL_ROSTER Then
                 selectedStaffDates.RosterStartDate = Nothing
                 selectedStaffDates.TemplateName = App.RosterHelpers.DepartmentFilter
                 ' Adding only when absent keeps a single entry per template.
@@ -194,7 +194,7 @@ Partial Friend Class RosterEditor
             ' The loop walks backwards so that removing an entry does not shift the indices still
             ' to be visited. It stops after the first match, so one entry at most is removed.
             For iRosterIndex = GetFinalisedDateCount(_comodFiles.FinalisedRosters) - 1 To 0 Step -1
-                If App.RosterHelpers.RosterType <> 0 Then
+                If App.RosterHelpers.RosterType <> modEnums.enumRosterType.NORMAL_ROSTER Then
                     If _comodFiles.FinalisedRosters(iRosterIndex).TemplateName = App.RosterHelpers.DepartmentFilter Then
                         RemoveFinalisedDate(_comodFiles.FinalisedRosters, iRosterIndex)
                         Exit For

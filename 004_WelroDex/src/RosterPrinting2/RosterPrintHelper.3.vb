@@ -146,7 +146,7 @@ Partial Module RosterPrintHelper
 
         ' The roster type with value 0 takes the pay group in force at SunDate; every other type
         ' uses the current group.
-        Department = If(iRosterType = 0, _comodFiles.Groups.GetPayGroupAt(SunDate), _comodFiles.Groups.Current)
+        Department = If(iRosterType = enumRosterType.NORMAL_ROSTER, _comodFiles.Groups.GetPayGroupAt(SunDate), _comodFiles.Groups.Current)
 
         ' The last two arguments decide whether cost figures appear (by the user's rights) and
         ' which staff the summary covers.
