@@ -172,8 +172,7 @@ Namespace GeoAddressLookup
             Dim matcher As New GeocodeMatcher(GeocodeMatcher.MatchLevel.Automatic)
             ' MatchAddress takes unit before region, while MatchAddressParts takes region before
             ' unit. The arguments here are reordered to match.
-            Dim result As GeocodeResult = matcher.MatchAddressParts(street, city, region, unit, country)
-            Return result
+            Return matcher.MatchAddressParts(street, city, region, unit, country)
         End Function
 
         <Serializable()>

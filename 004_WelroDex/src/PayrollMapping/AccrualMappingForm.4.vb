@@ -30,7 +30,7 @@ Namespace PayrollMapping
             For mappingIndex As Integer = 0 To _fileMappings.Count - 1
                 Dim mapping As clsGenericAccrImport.clsFileMapping = _fileMappings(mappingIndex)
                 If mapping.PayGroupBatch = cmbBatches.Text Then
-                    If mapping.ProfileName = CStr(cmbPayrollFormat.Text) Then
+                    If mapping.ProfileName = cmbPayrollFormat.Text Then
                         ' Cuts the grid back to its fixed header row before refilling it. If no
                         ' mapping matches, the grid keeps its rows.
                         fgrdAccmap.Rows.Count = 1
@@ -86,7 +86,7 @@ Namespace PayrollMapping
             ' only one entry for this batch and format, the one nearest the end of the list.
             For mappingIndex As Integer = _fileMappings.Count - 1 To 0 Step -1
                 If _fileMappings(mappingIndex).PayGroupBatch = cmbBatches.Text Then
-                    If _fileMappings(mappingIndex).ProfileName = CStr(cmbPayrollFormat.Text) Then
+                    If _fileMappings(mappingIndex).ProfileName = cmbPayrollFormat.Text Then
                         _fileMappings.RemoveAt(mappingIndex)
                         Exit For
                     End If
