@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmEndOfDay_API
-    Inherits System.Windows.Forms.Form
-
-End Class
-End Namespace

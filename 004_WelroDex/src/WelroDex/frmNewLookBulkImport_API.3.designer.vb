@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Public Class frmNewLookBulkImport_API
-    Inherits frmBulkImport_API
-
-End Class
-End Namespace

@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookBulkImport_API
-    Inherits WelroDex.frmBulkImport_API
-
-End Class
-End Namespace

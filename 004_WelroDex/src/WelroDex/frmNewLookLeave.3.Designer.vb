@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookLeave
-    Inherits WelroDex.frmCombinedLeaveUnavailability
-
-End Class
-End Namespace

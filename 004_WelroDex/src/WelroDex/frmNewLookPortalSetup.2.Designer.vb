@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookPortalSetup
-    Inherits frmPortalSetup
-
-End Class
-End Namespace

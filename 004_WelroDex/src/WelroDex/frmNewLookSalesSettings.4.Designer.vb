@@ -1,5 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookSalesSettings
-    Inherits frmSalesSettings
-End Class
-End Namespace

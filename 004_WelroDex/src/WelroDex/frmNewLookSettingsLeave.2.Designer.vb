@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookSettingsLeave
-    Inherits frmSportalLeaveRequestRestrictions
-
-End Class
-End Namespace

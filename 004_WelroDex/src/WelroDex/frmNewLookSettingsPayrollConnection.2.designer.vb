@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookSettingsPayrollConnection
-    Inherits frmSettingsDB
-
-End Class
-End Namespace

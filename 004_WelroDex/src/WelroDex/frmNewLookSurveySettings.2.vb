@@ -1,7 +1,0 @@
-Namespace WelroDex
-Partial Public Class frmNewLookSurveySettings
-    Inherits frmSurveySettings
-
-End Class
-
-End Namespace

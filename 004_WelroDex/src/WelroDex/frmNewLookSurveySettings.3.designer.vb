@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookSurveySettings
-    Inherits frmSurveySettings
-
-End Class
-End Namespace

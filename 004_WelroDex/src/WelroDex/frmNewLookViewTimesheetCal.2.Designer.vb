@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class frmNewLookViewTimesheetCal
-    Inherits WelroDex.frmViewTimesheet
-
-End Class
-End Namespace

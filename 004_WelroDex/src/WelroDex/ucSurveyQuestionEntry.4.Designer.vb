@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class ucSurveyQuestionEntry
-    Inherits System.Windows.Forms.UserControl
-
-End Class
-End Namespace

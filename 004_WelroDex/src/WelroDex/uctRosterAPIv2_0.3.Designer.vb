@@ -1,6 +1,0 @@
-Namespace WelroDex
-Partial Class uctRosterAPIv2_0
-    Inherits System.Windows.Forms.UserControl
-
-End Class
-End Namespace
