@@ -89,7 +89,7 @@ Namespace WelroDex
                         StaffList = sSite.Site_Stafflist()
                         GetSiteName(sSite)
 
-                        bAsSubSites = IsChecked(GetReportAsSubsitesCheckBox2(SRSites)) AndAlso _comodFiles.GarviDex.PrintSubSitesSeperatelty
+                        bAsSubSites = IsChecked(GetReportAsSubsitesCheckBox(SRSites)) AndAlso _comodFiles.GarviDex.PrintSubSitesSeperatelty
 
                         ' A payroll bureau location always reports by sub-site, whatever the
                         ' checkbox says.

@@ -161,7 +161,7 @@ Partial Public Class frmOnboardingConfig
         End Try
     End Sub
 
-    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles btnClose.Click
+    Private Sub OnCloseClick(sender As Object, e As EventArgs) Handles btnClose.Click
         Me.Close()
     End Sub
 

@@ -188,7 +188,7 @@ Partial Public Class frmOnboardingStaffManagement
     ''' Runs on Shown, after InitFields and LoadStaffObject have filled the staff list that a portal
     ''' miss is checked against.
     ''' </summary>
-    Private Sub OnFormLoad2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub OnFormShown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         InitFields()
 

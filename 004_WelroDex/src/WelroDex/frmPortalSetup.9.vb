@@ -55,7 +55,7 @@ Partial Public Class frmPortalSetup
         t = Nothing
     End Sub
 
-    Private Sub GoToNextTab2(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ReturnToSecurityTabIfInvalid(ByVal sender As Object, ByVal e As System.EventArgs)
         ' A failed check sends the user back to Security, unless a return to Site Information is
         ' already pending.
         If (okToChangeActiveIndex() = False And Not (_activeTab Is tabSiteInformation)) Then

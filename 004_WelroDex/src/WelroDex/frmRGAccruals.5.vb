@@ -66,7 +66,7 @@ Partial Public Class frmRGAccruals
 
         ' Sub-sites are reported separately only when both the report option and the setting are
         ' on.
-        bSubSites = IsCheckBoxChecked12(GetReportAsSubsites(_siteListSelection)) AndAlso _comodFiles.GarviDex.PrintSubSitesSeperatelty
+        bSubSites = IsCheckBoxChecked(GetReportAsSubsites(_siteListSelection)) AndAlso _comodFiles.GarviDex.PrintSubSitesSeperatelty
 
         ' On the payroll bureau location, sub-sites are always reported separately, whatever the
         ' option says.
@@ -272,7 +272,7 @@ Partial Public Class frmRGAccruals
 
                     ' Rate and cost stay 0 unless the option is on and the user can see
                     ' financials. For example, a rate of 25.00 × 38.5 hours gives a cost of 962.5.
-                    If IsCheckBoxChecked12(GetIncludeEstimatedCostBox(Me)) Then
+                    If IsCheckBoxChecked(GetIncludeEstimatedCostBox(Me)) Then
                         If CompilerShims.RosterHelpers.CanSeeFinancials() Then
                             sRate = staffListItem.BaseHourlyRate
                             sCost = sRate * sHoursAt
@@ -413,7 +413,7 @@ Partial Public Class frmRGAccruals
 
             col = GridActions.addColumn(StringTable.StringTable.GetMessageText(551726), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
             ' The booked column is hidden unless bookings are included.
-            SetColumnVisible9(col, chkIncludeBookings.Checked)
+            SetColumnVisible(col, chkIncludeBookings.Checked)
             SetColumnNumericAction(col, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
             col.ColumnFormat = StringTable.StringTable.GetMessageText(496520)
 
@@ -434,7 +434,7 @@ Partial Public Class frmRGAccruals
                 col.ColumnFormat = StringTable.StringTable.GetMessageText(552036)
 
                 col = GridActions.addColumn(sAccrualName & StringTable.StringTable.GetMessageText(551770), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
-                SetColumnVisible9(col, chkIncludeBookings.Checked)
+                SetColumnVisible(col, chkIncludeBookings.Checked)
                 SetColumnNumericAction(col, clGRidActions.ClColumnProperties.ecolNumericActions.Total)
                 col.ColumnFormat = StringTable.StringTable.GetMessageText(496520)
 

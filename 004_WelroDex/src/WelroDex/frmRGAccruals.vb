@@ -97,7 +97,7 @@ Partial Public Class frmRGAccruals
         Return DirectCast(target, frmRGAccruals).SurnameFirstNameRadio
     End Function
 
-    Friend Shared Function IsCheckBoxChecked12(ByVal checkBox As Object) As Boolean
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
         Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
     End Function
 
@@ -105,7 +105,7 @@ Partial Public Class frmRGAccruals
         DirectCast(target, clGRidActions.ClColumnProperties).NumericAction = value
     End Sub
 
-    Friend Shared Sub SetColumnVisible9(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetColumnVisible(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).Visible = value
     End Sub
 

@@ -186,7 +186,7 @@ Partial Public Class frmRGBaseReport
             NewStep.TabPage = SpecificTabPage
             NewStep.DataCollectors = New List(Of clReportInfo.clDataCollector)
 
-            AddWizardStep2(_reportInfo, NewStep)
+            AddWizardStep(_reportInfo, NewStep)
 
             'now save the index into the returnvalue
             NewStep.StepIndex = _reportInfo.WizardSteps.Count - 1

@@ -262,7 +262,7 @@ Partial Public Class frmRGBaseReport
         Return DirectCast(target, clAccess).AllDepartmentsAccessible()
     End Function
 
-    Friend Shared Sub AddWizardStep2(ByVal target As Object, ByVal value As Object)
+    Friend Shared Sub AddWizardStep(ByVal target As Object, ByVal value As Object)
         DirectCast(target, clReportInfo).WizardSteps.Add(DirectCast(value, clReportInfo.clWizardStep))
     End Sub
 

@@ -32,7 +32,7 @@ Namespace WelroDex
             For SiteIndex = 0 To LastSiteIndex
                 SiteCode = SRSites.SelectedSitesList(True).Keys(SiteIndex)
                 ThisInfo = CompilerShims.RosterHelpers.GetSiteFiles(Me, SiteCode, backupGarvidex, SiteAccess)
-                If IsValidText(SiteCode) Then
+                If TryLoadAccount(SiteCode) Then
                     ThisSiteGroups = ThisInfo.Site_Groups_V1(Me)
                     ' If a site code appears twice, only its first entry is kept.
                     If ListOfPayGroupsBysite.ContainsKey(SiteCode) = False Then
@@ -119,7 +119,7 @@ Namespace WelroDex
             backupGroups = _comodMain.Clone(Of clGroups)(_comodFiles.Groups)
 
             _comodFiles.Groups = ThisInfo.Site_Groups_V1(Me)
-            IsValidText(SiteCode)
+            TryLoadAccount(SiteCode)
 
             ListUsedOnThisProg = New SortedList(Of String, List(Of Timesheet.Split))
             ListOfScheduledHours = New SortedList(Of String, Integer)
@@ -131,7 +131,7 @@ Namespace WelroDex
 
             ' Sub-site adjustment applies when the sub-site box is ticked and the setting allows
             ' it, or always at a payroll bureau location.
-            InSched = IsCheckBoxChecked4(GetReportAsSubsitesBox(SRSites)) AndAlso _comodFiles.GarviDex.PrintSubSitesSeperatelty
+            InSched = IsCheckBoxChecked(GetReportAsSubsitesBox(SRSites)) AndAlso _comodFiles.GarviDex.PrintSubSitesSeperatelty
             If _comodFiles.GarviDex.CentralisedPayrollBureau Then
                 If _comodFiles.GarviDex.ThisLocationIsPayrollBureau Then
                     InSched = True

@@ -211,13 +211,13 @@ Partial Public Class frmRGClockOnDeptandRole
         l_colsite.Visible = True
         ' The site column starts a new page and groups rows. The staff column groups rows within a
         ' site but does not break the page.
-        SetColumnPageBreak3(l_colsite, True)
-        SetColumnGroupBy3(l_colsite, True)
+        SetColumnPageBreak(l_colsite, True)
+        SetColumnGroupBy(l_colsite, True)
 
         l_colstaff = GridActions.addColumn(StringTable.StringTable.GetMessageText(272256), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
         l_colstaff.Visible = True
-        SetColumnPageBreak3(l_colstaff, False)
-        SetColumnGroupBy3(l_colstaff, True)
+        SetColumnPageBreak(l_colstaff, False)
+        SetColumnGroupBy(l_colstaff, True)
 
         GridActions.addColumn(StringTable.StringTable.GetMessageText(131624), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).Visible = True
 

@@ -271,11 +271,11 @@ Partial Public Class frmRGClockOnDeptandRole
         Return DirectCast(target, frmRGClockOnDeptandRole).rdSurnameFirstName
     End Function
 
-    Friend Shared Function IsCheckBoxChecked4(ByVal checkBox As Object) As Boolean
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
         Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
     End Function
 
-    Friend Shared Sub SetColumnGroupBy3(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetColumnGroupBy(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
     End Sub
 
@@ -283,7 +283,7 @@ Partial Public Class frmRGClockOnDeptandRole
         DirectCast(target, clGRidActions.ClColumnProperties).NumericAction = value
     End Sub
 
-    Friend Shared Sub SetColumnPageBreak3(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetColumnPageBreak(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).PageBreak = value
     End Sub
 
@@ -300,7 +300,7 @@ Partial Public Class frmRGClockOnDeptandRole
         Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
     End Function
 
-    Friend Shared Function IsValidText(ByVal siteCode As Object) As Boolean
+    Friend Shared Function TryLoadAccount(ByVal siteCode As Object) As Boolean
         Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
     End Function
 

@@ -37,7 +37,7 @@ Partial Public Class clsFormWrappers
                     End If
                 End If
 
-                dr(Global.StringTable.StringTable.GetMessageText(67442)) = GetStaffCode2(StaffItem)
+                dr(Global.StringTable.StringTable.GetMessageText(67442)) = GetOldStaffCode(StaffItem)
                 dr(Global.StringTable.StringTable.GetMessageText(320722)) = StaffItem.Gender
 
                 If chkShowBaseRate.Checked Then
@@ -184,7 +184,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(target, frmRGEntitlements).chkNonPayrollStaff
         End Function
 
-        Friend Shared Function GetReportAsSubsitesCheckBox2(ByVal target As Object) As Object
+        Friend Shared Function GetReportAsSubsitesCheckBox(ByVal target As Object) As Object
             Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
         End Function
 
@@ -196,7 +196,7 @@ Partial Public Class clsFormWrappers
             Return DirectCast(target, frmRGEntitlements).chkShowTerminated
         End Function
 
-        Friend Shared Function GetStaffCode2(ByVal target As Object) As Object
+        Friend Shared Function GetOldStaffCode(ByVal target As Object) As Object
             Return DirectCast(target, ObsaTo.Core.StaffListItem).OldStaffCode
         End Function
 

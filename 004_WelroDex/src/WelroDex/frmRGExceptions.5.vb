@@ -197,14 +197,14 @@ Partial Public Class frmRGExceptions
             LoadLeaveRolesForSites()
         End If
         ' Dollar values need both the feature to be enabled and the checkbox to be ticked.
-        includeDollars = IsFeatureEnabled() AndAlso chkIncludeDollars.Checked
+        includeDollars = CanSeeFinancials() AndAlso chkIncludeDollars.Checked
 
         For sitecount = 0 To SiteListSelection(False) - 1
             code = SiteListSelection.SelectedSitesList(True).Keys(sitecount)
             ' Site files are fetched for every listed site before the allowed check. Sites that
             ' are not allowed add no rows but are still unlocked below.
             db = CompilerShims.RosterHelpers.GetSiteFiles(Me, code, lochSettings, accessCopy)
-            siteAllowed = IsAllowedName(code)
+            siteAllowed = TryLoadAccount(code)
             Me.ShowProgress(sitecount + 1, SiteListSelection(False), StringTable.StringTable.GetMessageText(551822))
 
             If siteAllowed Then
@@ -798,12 +798,12 @@ Partial Public Class frmRGExceptions
         cAddedColumn = GridActions.addColumn(LookupString(319492), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
         ' The first column starts a new page for each group.
         cAddedColumn.PageBreak = True
-        SetColumnGroupBy6(cAddedColumn, True)
+        SetColumnGroupBy(cAddedColumn, True)
 
         If CType(GetGroupByPeriod(Me), CheckBox).Checked Then
             cAddedColumn = GridActions.addColumn(LookupString(561716), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
             cAddedColumn.ColumnFormat = StringTable.StringTable.GetMessageText(562938)
-            SetColumnGroupBy6(cAddedColumn, True)
+            SetColumnGroupBy(cAddedColumn, True)
         End If
 
         cAddedColumn = GridActions.addColumn(StringTable.StringTable.GetMessageText(272256), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
@@ -811,7 +811,7 @@ Partial Public Class frmRGExceptions
         ' The date column is grouped only when the range spans more than one day difference.
         ' Monday to Tuesday gives 1 and is not grouped, while Monday to Wednesday gives 2 and is
         ' grouped.
-        SetColumnGroupBy6(cAddedColumn, DateDiff(DateInterval.Day, firstWeekDate, UpToDate) > 1)
+        SetColumnGroupBy(cAddedColumn, DateDiff(DateInterval.Day, firstWeekDate, UpToDate) > 1)
 
         GridActions.addColumn(LookupString(43298), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).IsPrivate = True
         GridActions.addColumn(LookupString(67442), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).IsPrivate = True
@@ -909,8 +909,8 @@ Partial Public Class frmRGExceptions
         End If
 
         GridActions.ShowGrandTotal = True
-        SetShowGroups(GetReportGroup5(Me), True)
-        SetFilterRow4(GetReportGroup5(Me), True)
+        SetShowGroups(GetReportGroup(Me), True)
+        SetFilterRow(GetReportGroup(Me), True)
         TitleValuesChanged(Nothing, Nothing)
         CompilerShims.RosterHelpers.UnlockForm(Nothing, userName, True, False)
         ' The settings and access data are restored from the copies taken at the start. They are

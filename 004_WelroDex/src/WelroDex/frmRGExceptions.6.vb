@@ -8,10 +8,10 @@ Partial Public Class frmRGExceptions
         Dim s, st, et As String
         s = BaseReportName
         Dim d As Date
-        d = CDate(DateRangeOrPeriodSelection.dtpStart.Value)
+        d = DateRangeOrPeriodSelection.dtpStart.Value
         ' For example, 5 March 2024 shows as 5-Mar-24.
         st = d.ToString("d-MMM-yy")
-        d = CDate(DateRangeOrPeriodSelection.dtpEnd.Value)
+        d = DateRangeOrPeriodSelection.dtpEnd.Value
         et = d.ToString("d-MMM-yy")
         If rdClockVPaid.Checked Then s += " - All clocked on staff that were not paid"
         If rdRosterVClock.Checked Then s += " - All rostered staff where at least one start or end time is missing"
@@ -81,7 +81,7 @@ Partial Public Class frmRGExceptions
                 Dim syl As clsSiteFiles
                 syl = CompilerShims.RosterHelpers.GetSiteFiles(Me, SiteName, GarviDex, Access)
 
-                If IsAllowedName(SiteName) Then
+                If TryLoadAccount(SiteName) Then
 
                     Dim kl As List(Of String)
                     kl = syl.Site_LeaveRoles(Me)
@@ -101,7 +101,7 @@ Partial Public Class frmRGExceptions
 
                 End If
 
-                ' This runs for every included site, even one that IsAllowedName rejects.
+                ' This runs for every included site, even one that TryLoadAccount rejects.
                 CompilerShims.RosterHelpers.UnlockForm(Nothing, UserName, True, False)
 
             End If

@@ -117,24 +117,24 @@ Partial Public Class frmRGExceptions
         Return DirectCast(target, frmRGSiteListSelection).chkReportAsSubsites
     End Function
 
-    Friend Shared Function GetReportGroup5(ByVal target As Object) As Object
+    Friend Shared Function GetReportGroup(ByVal target As Object) As Object
         Return DirectCast(target, frmRGExceptions).ReportGroup
     End Function
 
-    Friend Shared Sub SetColumnGroupBy6(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetColumnGroupBy(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
     End Sub
 
-    Friend Shared Sub SetFilterRow4(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetFilterRow(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
 
     ' Dollar figures need one of the financial permissions (the same test enables the box).
-    Friend Shared Function IsFeatureEnabled() As Boolean
+    Friend Shared Function CanSeeFinancials() As Boolean
         Return _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) OrElse _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)
     End Function
 
-    Friend Shared Function IsAllowedName(ByVal siteCode As Object) As Boolean
+    Friend Shared Function TryLoadAccount(ByVal siteCode As Object) As Boolean
         Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
     End Function
 

@@ -126,7 +126,7 @@ Partial Public Class frmRGLeaveReport
                                     ' and its end time is stretched to each later split's end. For
                                     ' example, 09:00-12:00 and 13:00-17:00 become one row showing
                                     ' 09:00-17:00.
-                                    If IsCheckBoxChecked16(GetShowShiftsCheck(Me)) OrElse rslLeaveShifts(LeaveKey).Count = 0 Then
+                                    If IsCheckBoxChecked(GetShowShiftsCheck(Me)) OrElse rslLeaveShifts(LeaveKey).Count = 0 Then
                                         rslLeaveShifts(LeaveKey).Add(ThisDay.Shifts(ShiftIdx).Splits(SplitIdx))
                                     Else
                                         rslLeaveShifts(LeaveKey)(0).EndTime = ThisDay.Shifts(ShiftIdx).Splits(SplitIdx).EndTime
@@ -165,7 +165,7 @@ Partial Public Class frmRGLeaveReport
                         Dim EndText As String = sp.EndTime.Hour.ToString(StringResources2.StringTable.GetMessageText(80660))
                         EndText = EndText & StringResources2.StringTable.GetMessageText(24932) & sp.EndTime.Minute.ToString(StringResources2.StringTable.GetMessageText(80660))
 
-                        If IsCheckBoxChecked16(GetShowShiftsCheck(Me)) Then
+                        If IsCheckBoxChecked(GetShowShiftsCheck(Me)) Then
                             ' With shifts shown, each row uses its own split's minutes instead of
                             ' the key's total.
                             Mins = CInt(DateDiff(DateInterval.Minute, sp.StartTime, sp.EndTime))

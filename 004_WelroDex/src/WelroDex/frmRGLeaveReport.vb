@@ -126,7 +126,7 @@ Partial Public Class frmRGLeaveReport
         Return DirectCast(target, frmRGLeaveReport).rdSurnameFirstName
     End Function
 
-    Friend Shared Function IsCheckBoxChecked16(ByVal checkBox As Object) As Boolean
+    Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
         Return Global.Availability.Dialogs.AvailabilityForm.IsCheckBoxChecked(checkBox)
     End Function
 

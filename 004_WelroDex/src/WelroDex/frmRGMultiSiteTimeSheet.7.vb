@@ -210,7 +210,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         GridActions.ShowGrandTotal = True
         SetShowGroups(_ReportGroup, True)
 
-        SetFilterRow7(GetReportGroup7(Me), False)
+        SetFilterRow(GetReportGroup(Me), False)
 
     End Sub
 

@@ -156,14 +156,14 @@ Partial Public Class frmRGMultiSiteTimeSheet
     End Sub
 
     ''' <summary>
-    ''' The enumerator is positioned before the first row; GetCurrentItem4 is valid only after
+    ''' The enumerator is positioned before the first row; GetCurrentItem is valid only after
     ''' MoveNext has returned True.
     ''' </summary>
     Friend Shared Function GetRowEnumerator(rows As Object) As Object
         Return DirectCast(rows, DataRowCollection).GetEnumerator()
     End Function
 
-    Friend Shared Function GetCurrentItem4(enumerator As Object) As Object
+    Friend Shared Function GetCurrentItem(enumerator As Object) As Object
         Return DirectCast(enumerator, IEnumerator).Current
     End Function
 
@@ -171,7 +171,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
     ''' The index is resolved at run time on whatever target is passed, so a target without a
     ''' matching indexer throws here, not at build time.
     ''' </summary>
-    Friend Shared Function LateIndexGet3(target As Object, arguments As Object, argumentNames As Object) As Object
+    Friend Shared Function LateIndexGet(target As Object, arguments As Object, argumentNames As Object) As Object
         Return Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexGet(target, DirectCast(arguments, Object()), DirectCast(argumentNames, String()))
     End Function
 
@@ -194,7 +194,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
     ''' DataColumnCollection.IndexOf returns -1 when no column has this name, so callers must check
     ''' before indexing.
     ''' </summary>
-    Friend Shared Function FindColumnIndex2(columns As Object, columnName As Object) As Integer
+    Friend Shared Function FindColumnIndex(columns As Object, columnName As Object) As Integer
         Return DirectCast(columns, DataColumnCollection).IndexOf(DirectCast(columnName, String))
     End Function
 
@@ -202,7 +202,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         Return DirectCast(gridActions, clGRidActions).RemoveColumn(DirectCast(columnName, String))
     End Function
 
-    Friend Shared Function ContainsText3(text As Object, searchText As Object) As Boolean
+    Friend Shared Function ContainsText(text As Object, searchText As Object) As Boolean
         Return DirectCast(text, String).Contains(DirectCast(searchText, String))
     End Function
 
@@ -222,7 +222,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         DirectCast(columnProperties, clGRidActions.ClColumnProperties).GroupBy = value
     End Sub
 
-    Friend Shared Sub SetColumnVisible7(columnProperties As Object, value As Boolean)
+    Friend Shared Sub SetColumnVisible(columnProperties As Object, value As Boolean)
         DirectCast(columnProperties, clGRidActions.ClColumnProperties).Visible = value
     End Sub
 
@@ -234,7 +234,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         DirectCast(columnProperties, clGRidActions.ClColumnProperties).ColumnFormat = DirectCast(columnFormat, String)
     End Sub
 
-    Friend Shared Sub SetNumericAction3(columnProperties As Object, value As clGRidActions.ClColumnProperties.ecolNumericActions)
+    Friend Shared Sub SetNumericAction(columnProperties As Object, value As clGRidActions.ClColumnProperties.ecolNumericActions)
         DirectCast(columnProperties, clGRidActions.ClColumnProperties).NumericAction = value
     End Sub
 
@@ -242,7 +242,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         DirectCast(groupControl, FlexGroupControl).ShowGroups = Value
     End Sub
 
-    Friend Shared Sub SetFilterRow7(groupControl As Object, Value As Boolean)
+    Friend Shared Sub SetFilterRow(groupControl As Object, Value As Boolean)
         DirectCast(groupControl, FlexGroupControl).FilterRow = Value
     End Sub
 
@@ -254,7 +254,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         Return CompilerShims.RosterHelpers.CanSeeFinancials()
     End Function
 
-    Friend Shared Sub SetControlEnabled6(control As Object, enabled As Boolean)
+    Friend Shared Sub SetControlEnabled(control As Object, enabled As Boolean)
         DirectCast(control, Control).Enabled = enabled
     End Sub
 
@@ -303,7 +303,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
         Return DirectCast(target, frmRGStaffSelection).chkMatchbyText
     End Function
 
-    Friend Shared Function GetReportGroup7(ByVal target As Object) As Object
+    Friend Shared Function GetReportGroup(ByVal target As Object) As Object
         Return DirectCast(target, frmRGMultiSiteTimeSheet).ReportGroup
     End Function
 

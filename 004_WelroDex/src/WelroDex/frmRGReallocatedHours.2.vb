@@ -111,7 +111,7 @@ Partial Public Class frmRGReallocatedHours
                 ' Only the first timesheet's pay groups are read. A site with no timesheets adds no
                 ' columns.
                 If Ltimesheet.Count > 0 Then
-                    For iPayCol = 0 To GetColumnCount2(Ltimesheet(0).PayGroups.Columns) - 1
+                    For iPayCol = 0 To GetColumnCount(Ltimesheet(0).PayGroups.Columns) - 1
                         strPayColName = Ltimesheet(0).PayGroups.Columns(iPayCol).Name
                         ' Names shared by several sites are kept once, in order of first appearance.
                         If Not _columnNames.Contains(strPayColName) Then
@@ -171,7 +171,7 @@ Partial Public Class frmRGReallocatedHours
                                 ' home site. Staff with an empty site list are never reported as
                                 ' working away.
                                 strFromSiteCode = strDestSiteCode
-                                objHomeSite = CopyObjectValue8(GetUniqueItem(staff.Sites, 0))
+                                objHomeSite = CopyObjectValue(GetUniqueItem(staff.Sites, 0))
 
                                 Dim lateArgs As Object() = New Object() {objHomeSite}
                                 Dim lateCopyBack As Boolean() = New Boolean() {True}
@@ -180,7 +180,7 @@ Partial Public Class frmRGReallocatedHours
                                 ' reference.
                                 Dim lateResult As Object = LateGetValue(_comodFiles.GarviDex.Sites, Nothing, LookupText(16690), lateArgs, Nothing, Nothing, lateCopyBack)
                                 If lateCopyBack(0) Then
-                                    objHomeSite = CopyObjectValue8(lateArgs(0))
+                                    objHomeSite = CopyObjectValue(lateArgs(0))
                                 End If
                                 iHomeSiteIndex = CInt(lateResult)
 
@@ -197,7 +197,7 @@ Partial Public Class frmRGReallocatedHours
                                 If _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
                                     strSiteEntity = _comodFiles.GlobalSettings.GetTABSEntity(strDestSiteCode, "")
                                     strHomeEntity = _comodFiles.GlobalSettings.GetTABSEntity(CStr(GetUniqueItem(staff.Sites, 0)), "")
-                                    If CompareStrings33(strSiteEntity, "", False) <> 0 AndAlso CompareStrings33(strSiteEntity, strHomeEntity, False) = 0 Then
+                                    If CompareStrings(strSiteEntity, "", False) <> 0 AndAlso CompareStrings(strSiteEntity, strHomeEntity, False) = 0 Then
                                         addSite = False
                                     End If
                                 End If
@@ -325,7 +325,7 @@ Partial Public Class frmRGReallocatedHours
             'REPORT COLUMNS
             GridActions.addColumn(CStr(LookupText(576670)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).GroupBy = True
             ' The first two columns are the grouping keys for the grid.
-            SetColumnGroupBy12(GridActions.addColumn(CStr(LookupText(178582)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing), True)
+            SetColumnGroupBy(GridActions.addColumn(CStr(LookupText(178582)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing), True)
             GridActions.addColumn(StringTable.StringTable.GetMessageText(576688), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
             SetColumnFormat(GridActions.addColumn(StringTable.StringTable.GetMessageText(247246), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing), StringTable.StringTable.GetMessageText(31406))
             SetColumnFormat(GridActions.addColumn(CStr(LookupText(571290)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing), StringTable.StringTable.GetMessageText(552036))
@@ -353,8 +353,8 @@ Partial Public Class frmRGReallocatedHours
             GridActions.addColumn(CStr(LookupText(576792)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).IsPrivate = True
 
             GridActions.ShowGrandTotal = True
-            SetShowGroups(GetReportGroup18(Me), False)
-            SetFilterRow13(GetReportGroup18(Me), False)
+            SetShowGroups(GetReportGroup(Me), False)
+            SetFilterRow(GetReportGroup(Me), False)
             AllowCustomisation = CStr(BoolToString(False))
 
             CompilerShims.RosterHelpers.UnlockForm(Nothing, strLoggedInUser, True, False)

@@ -306,7 +306,7 @@ Partial Public Class frmRGReallocatedHours
             ' Shows a grand total row for the totalled columns.
             GridActions.ShowGrandTotal = True
             SetShowGroups(_ReportGroup, False)
-            SetFilterRow13(_ReportGroup, False)
+            SetFilterRow(_ReportGroup, False)
             AllowCustomisation = CStr(False)
 
         Finally

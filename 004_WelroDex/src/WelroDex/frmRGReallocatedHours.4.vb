@@ -15,7 +15,7 @@ Partial Public Class frmRGReallocatedHours
         Dim FromDate As Date = ToDate.AddDays(-13)
         FromDate.AddDays(7)
 
-        Dim Settings As Object = GetSharedValue2()
+        Dim Settings As Object = GetGarviDexSettings()
         Dim UseFortnightly As Boolean = Not _comodFiles.GarviDex.FortnightlyTimesheet
         Dim uname = WelroDex.Cloud.Session.modSession.Username
         ' This snapshot is taken before the settings are replaced. Indexes found in it are used
@@ -91,7 +91,7 @@ Partial Public Class frmRGReallocatedHours
                 If StaffIndex = -1 Then Continue For
 
                 'Staff working away from their home site
-                If GetStringCount(StaffM(StaffIndex).Sites) > 0 AndAlso CompareStrings33(StaffM(StaffIndex).Sites(0), SiteName, False) <> 0 Then
+                If GetStringCount(StaffM(StaffIndex).Sites) > 0 AndAlso CompareStrings(StaffM(StaffIndex).Sites(0), SiteName, False) <> 0 Then
 
                     If Not SitesAsExportedInTabs.Contains(StaffM(StaffIndex).Sites(0)) Then
                         SitesAsExportedInTabs.Add(StaffM(StaffIndex).Sites(0))
@@ -103,7 +103,7 @@ Partial Public Class frmRGReallocatedHours
                     If _comodFiles.GarviDex.PayrollFormat = modEnums.enmPayrollFormat.TABS Then
                         Dim SiteEntity As String = _comodFiles.GlobalSettings.GetTABSEntity(SiteName, "")
                         Dim HomeEntity As String = _comodFiles.GlobalSettings.GetTABSEntity(StaffM(StaffIndex).Sites(0), "")
-                        If CompareStrings33(SiteEntity, "", False) <> 0 AndAlso CompareStrings33(SiteEntity, HomeEntity, False) = 0 Then
+                        If CompareStrings(SiteEntity, "", False) <> 0 AndAlso CompareStrings(SiteEntity, HomeEntity, False) = 0 Then
                             ShowHomeSite = False
                         End If
                     End If
@@ -153,7 +153,7 @@ Partial Public Class frmRGReallocatedHours
                     For paidsplitIndex As Integer = 0 To ts.Rows(TimeSheetRowIndex).Days(DayIndex).PaidSplits.Count - 1
                         Dim key As String = ts.Rows(TimeSheetRowIndex).Days(DayIndex).PaidSplits(paidsplitIndex).ReallocatedFrom
                         ' A split with no source site is not a reallocation.
-                        If CompareStrings33(key, "", False) = 0 Then Continue For
+                        If CompareStrings(key, "", False) = 0 Then Continue For
 
                         Dim ReallocatedFromName As String
                         ' Sites with no page entry are shown by their raw key.
@@ -177,7 +177,7 @@ Partial Public Class frmRGReallocatedHours
                         End If
 
                         For ColumnIndex As Integer = 0 To GetSubmittedColumnCount(ts.Columns) - 1
-                            Dim Minutes As Integer = CInt(RoundValue6(ts.Rows(TimeSheetRowIndex).Days(DayIndex).PaidSplits(paidsplitIndex).SplitColumnMinutes(ColumnIndex).rawGetMinutes(0)))
+                            Dim Minutes As Integer = CInt(RoundValue(ts.Rows(TimeSheetRowIndex).Days(DayIndex).PaidSplits(paidsplitIndex).SplitColumnMinutes(ColumnIndex).rawGetMinutes(0)))
                             Dim PayRate As Single = GetRawWage(ts.Rows(TimeSheetRowIndex).Days(DayIndex).PaidSplits(paidsplitIndex).SplitColumnMinutes(ColumnIndex))
 
                             ' A split is listed if either minutes or rate is non-zero, so a
@@ -195,7 +195,7 @@ Partial Public Class frmRGReallocatedHours
         Next
 
         'Second Part - Adding Columns
-        SetColumnGroupBy12(GridActions.addColumn(CStr(LookupText(576670)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing), True)
+        SetColumnGroupBy(GridActions.addColumn(CStr(LookupText(576670)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing), True)
         GridActions.addColumn(CStr(LookupText(178582)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).GroupBy = True
         GridActions.addColumn(CStr(LookupText(576688)), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing)
         GridActions.addColumn(StringTable.StringTable.GetMessageText(247246), True, -1, False, False, clGRidActions.ClColumnProperties.ecolNumericActions.None, False, Nothing).ColumnFormat = CStr(LookupText(31406))
@@ -226,8 +226,8 @@ Partial Public Class frmRGReallocatedHours
         GridActions.ShowGrandTotal = True
 
         ' The group panel and filter row are turned off for this report.
-        CType(GetReportGroup18(Me), FlexGroupControl).ShowGroups = False
-        CType(GetReportGroup18(Me), FlexGroupControl).FilterRow = False
+        CType(GetReportGroup(Me), FlexGroupControl).ShowGroups = False
+        CType(GetReportGroup(Me), FlexGroupControl).FilterRow = False
 
         AllowCustomisation = CStr(False)
 

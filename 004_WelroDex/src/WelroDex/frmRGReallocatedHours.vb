@@ -322,11 +322,11 @@ Partial Public Class frmRGReallocatedHours
         Return Global.CompilerShims.RosterHelpers.UseCustomisedAward(sheet, award)
     End Function
 
-    Friend Shared Function CompareStrings33(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
+    Friend Shared Function CompareStrings(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean) As Integer
         Return Global.App.RosterHelpers.CompareStrings(left, right, textCompare)
     End Function
 
-    Friend Shared Function CopyObjectValue8(ByVal value As Object) As Object
+    Friend Shared Function CopyObjectValue(ByVal value As Object) As Object
         Return Global.WelroDex._comodMain.CopyObjectValue(value)
     End Function
 
@@ -342,7 +342,7 @@ Partial Public Class frmRGReallocatedHours
         Return DirectCast(target, DateTimePicker).Value
     End Function
 
-    Friend Shared Function GetReportGroup18(ByVal target As Object) As Object
+    Friend Shared Function GetReportGroup(ByVal target As Object) As Object
         Return DirectCast(target, frmRGReallocatedHours).ReportGroup
     End Function
 
@@ -366,11 +366,11 @@ Partial Public Class frmRGReallocatedHours
         Return DirectCast(target, Control).Visible
     End Function
 
-    Friend Shared Function RoundValue6(ByVal value As Double) As Double
+    Friend Shared Function RoundValue(ByVal value As Double) As Double
         Return Global.App.RosterHelpers.RoundValue(value)
     End Function
 
-    Friend Shared Sub SetColumnGroupBy12(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetColumnGroupBy(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, clGRidActions.ClColumnProperties).GroupBy = value
     End Sub
 
@@ -390,11 +390,11 @@ Partial Public Class frmRGReallocatedHours
         Return DirectCast(target, C1FlexGrid).Rows
     End Function
 
-    Friend Shared Function GetColumnCount2(ByVal target As Object) As Integer
+    Friend Shared Function GetColumnCount(ByVal target As Object) As Integer
         Return DirectCast(target, List(Of ObsaTo.Core.PayGroup.Column)).Count
     End Function
 
-    Friend Shared Sub SetFilterRow13(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetFilterRow(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
 
@@ -463,7 +463,7 @@ Partial Public Class frmRGReallocatedHours
     End Function
 
     ' The settings the report works on while it reads the sites.
-    Friend Shared Function GetSharedValue2() As Object
+    Friend Shared Function GetGarviDexSettings() As Object
         Return _comodFiles.GarviDex
     End Function
 

@@ -40,7 +40,7 @@ Partial Public Class frmRGRosterPrint
         ' Drawing stays off until every style and heading change is done. It is turned back on
         ' only at the end of this method.
         ReportGrid.Redraw = False
-        RemoveFilterRow4(GetReportGroup19(Me))
+        RemoveFilterRow(GetReportGroup(Me))
         ReportGrid.Styles.Fixed.TextAlign = TextAlignEnum.CenterCenter
         ReportGrid.Styles.Fixed.WordWrap = True
         ReportGrid.AutoSizeRows()

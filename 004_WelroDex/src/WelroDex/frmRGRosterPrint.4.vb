@@ -99,7 +99,7 @@ Partial Public Class frmRGRosterPrint
             ShowProgress(siteIndex + 1, _siteListSelection(False), StringResources2.StringTable.GetMessageText(551822))
             siteFiles = CompilerShims.RosterHelpers.GetSiteFiles(Me, siteCode, lochSettings, access)
 
-            If IsValidText(siteCode) Then
+            If TryLoadAccount(siteCode) Then
                 rosters = siteFiles.Site_ListOfRosters(Me, dateFrom, dateTo)
 
                 ' Rosters are passed through AdjustForDummySites only when sub-sites are printed
@@ -161,7 +161,7 @@ Partial Public Class frmRGRosterPrint
                                     End If
 
                                     staff = CType(GetStaffRecord(siteFiles, staffCode), StaffListItem)
-                                    If Not RestrictDepartments2(siteFiles) OrElse siteFiles.AllDepartmentsAccessible() OrElse IsEmployeeInAllowedDepts(siteFiles, staff) Then
+                                    If Not RestrictDepartments(siteFiles) OrElse siteFiles.AllDepartmentsAccessible() OrElse IsEmployeeInAllowedDepts(siteFiles, staff) Then
                                         'Check selected dept
                                         include = (selectedDepts.Count = 0)
                                         For deptIndex = 0 To splits.Count - 1
@@ -325,7 +325,7 @@ Partial Public Class frmRGRosterPrint
 
         GridActions.ShowGrandTotal = True
         SetShowGroups(_ReportGroup, True)
-        SetFilterRow14(_ReportGroup, True)
+        SetFilterRow(_ReportGroup, True)
         TitleValuesChanged(Nothing, Nothing)
 
         ' The unlock is repeated after the grid setup, so the form ends unlocked even when there

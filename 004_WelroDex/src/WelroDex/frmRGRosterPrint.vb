@@ -276,7 +276,7 @@ Partial Public Class frmRGRosterPrint
         Return DirectCast(target, frmRGDateRangeOrPeriodSelection).dtpEnd
     End Function
 
-    Friend Shared Function GetReportGroup19(ByVal target As Object) As Object
+    Friend Shared Function GetReportGroup(ByVal target As Object) As Object
         Return DirectCast(target, frmRGRosterPrint).ReportGroup
     End Function
 
@@ -288,7 +288,7 @@ Partial Public Class frmRGRosterPrint
         DirectCast(target, FlexGroupControl).AllowSorting = value
     End Sub
 
-    Friend Shared Sub SetFilterRow14(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetFilterRow(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
 
@@ -296,15 +296,15 @@ Partial Public Class frmRGRosterPrint
         Return DirectCast(roster, ObsaTo.Core.Roster).StartDate
     End Function
 
-    Friend Shared Sub RemoveFilterRow4(ByVal target As Object)
+    Friend Shared Sub RemoveFilterRow(ByVal target As Object)
         DirectCast(target, FlexGroupControl).RemoveFilterRow()
     End Sub
 
-    Friend Shared Function IsValidText(ByVal siteCode As Object) As Boolean
+    Friend Shared Function TryLoadAccount(ByVal siteCode As Object) As Boolean
         Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
     End Function
 
-    Friend Shared Function RestrictDepartments2(ByVal siteFiles As Object) As Boolean
+    Friend Shared Function RestrictDepartments(ByVal siteFiles As Object) As Boolean
         Return DirectCast(siteFiles, clsSiteFiles).RestrictDepartments()
     End Function
 

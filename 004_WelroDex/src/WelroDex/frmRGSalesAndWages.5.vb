@@ -179,8 +179,8 @@ Partial Public Class frmRGSalesAndWages
 
         GridActions.ShowGrandTotal = True
 
-        SetShowGroups(GetReportGroup21(Me), True)
-        SetFilterRow16(GetReportGroup21(Me), True)
+        SetShowGroups(GetReportGroup(Me), True)
+        SetFilterRow(GetReportGroup(Me), True)
 
         TitleValuesChanged(Nothing, Nothing)
 

@@ -197,15 +197,15 @@ Partial Public Class frmRGSalesAndWages
         Return DirectCast(target, ObsaTo.Core.Timesheet).EndDate
     End Function
 
-    Friend Shared Function GetReportGroup21(ByVal target As Object) As Object
+    Friend Shared Function GetReportGroup(ByVal target As Object) As Object
         Return DirectCast(target, frmRGSalesAndWages).ReportGroup
     End Function
 
     Friend Shared Sub SetRecordSiteCode(ByVal target As Object, ByVal value As Object)
-        DirectCast(target, Roster2.RosterRecord).SiteCode = DirectCast(value, Object)
+        DirectCast(target, Roster2.RosterRecord).SiteCode = value
     End Sub
 
-    Friend Shared Sub SetFilterRow16(ByVal target As Object, ByVal value As Boolean)
+    Friend Shared Sub SetFilterRow(ByVal target As Object, ByVal value As Boolean)
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
 

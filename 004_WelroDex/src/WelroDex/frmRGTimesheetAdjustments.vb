@@ -97,7 +97,7 @@ Namespace WelroDex
 
                             Dim CurrentTimeSheets As List(Of Timesheet) _
                                 = SiteFiles.Site_ListOfTimeSheets(Me, datefrom, dateto,
-                                    Me.IsCheckBoxChecked10(Me.GetMostRecentOnlyCheckBox(Me)),
+                                    Me.IsCheckBoxChecked(Me.GetMostRecentOnlyCheckBox(Me)),
                                     Me.chkUseSitetimeSheet.Checked, False)
 
                             ' Timesheets are swapped for their subsite form before pay columns are
@@ -253,7 +253,7 @@ Namespace WelroDex
                                                 End If
 
                                                 staffName = StaffUtilsv2_0._StaffListItem.modAPIStaffListItem.FullName(siteKey, CurrentEmployee,
-                                                    Me.IsRadioButtonChecked(Me.GetSurnameFirstNameRadio3(Me)), False,
+                                                    Me.IsRadioButtonChecked(Me.GetSurnameFirstNameRadio(Me)), False,
                                                     _comodMain.UsingXero(False), _comodMain.IsPayroll(), False, False, False, False)
 
                                                 Dim staffPayGroup As String = CurrentEmployee.PayGroup
@@ -488,7 +488,7 @@ RestoreSettings:
                 Return StringTable.StringTable.GetMessageText(id)
             End Function
 
-            Friend Shared Function IsCheckBoxChecked10(ByVal checkBox As Object) As Boolean
+            Friend Shared Function IsCheckBoxChecked(ByVal checkBox As Object) As Boolean
                 Return DirectCast(checkBox, CheckBox).Checked
             End Function
 
@@ -533,7 +533,7 @@ RestoreSettings:
                 Return DirectCast(radio, RadioButton).Checked
             End Function
 
-            Friend Shared Function GetSurnameFirstNameRadio3(ByVal target As Object) As Object
+            Friend Shared Function GetSurnameFirstNameRadio(ByVal target As Object) As Object
                 Return DirectCast(target, frmRGMultiSiteTimeSheet).rdSurnameFirstName
             End Function
 
