@@ -97,7 +97,7 @@ Public Class frmOnboardingEmailPreview
                 Dim PbIcon As New PictureBox
                 AddHandler PbIcon.Click, AddressOf DelAttachment
                 PbIcon.Image = AppResources.ImageResources.Deleteicon16
-                PbIcon.Tag = CStr(FName)
+                PbIcon.Tag = FName
                 PbIcon.Size = New Size(p.Height, p.Height)
                 PbIcon.SizeMode = PictureBoxSizeMode.CenterImage
                 p.Controls.Add(PbIcon)

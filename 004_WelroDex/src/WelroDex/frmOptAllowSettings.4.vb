@@ -231,7 +231,7 @@ Partial Public Class frmOptAllowSettings
         Dim sCurretSelCol As String
 
         With Me.grdAllowAvail
-            sCurretSelCol = CStr(.Cols(e.Col).Name)
+            sCurretSelCol = .Cols(e.Col).Name
             If sCurretSelCol = "Allowable" Then
                 HasChanges = True
             End If

@@ -122,7 +122,7 @@ Public Class frmRGDailyStaffNotes
                 Dim missing As New List(Of String)
                 ' A start date equal to the end date is accepted. Only a start after the end is
                 ' rejected.
-                If CDate(_frmPeriodSel.dtpStart.Value) > CDate(_frmPeriodSel.dtpEnd.Value) Then
+                If _frmPeriodSel.dtpStart.Value > _frmPeriodSel.dtpEnd.Value Then
                     missing.Add("End date is before start date")
                 End If
 

@@ -590,44 +590,44 @@ Public Class frmRGJobCosting
         GetJobCostingSettings = New clRGJobCosting.JobCostingSettings
         Dim SelSites As New List(Of String)
 
-        For SiteIndex = 0 To CType(Me, frmRGJobCosting).SRSites(False) - 1
-            SelSites.Add(CType(Me, frmRGJobCosting).SRSites.SelectedSitesList(True).Keys(SiteIndex))
+        For SiteIndex = 0 To Me.SRSites(False) - 1
+            SelSites.Add(Me.SRSites.SelectedSitesList(True).Keys(SiteIndex))
         Next
 
         ' Date drops the time part, so the time held by the pickers does not shift the range.
-        GetJobCostingSettings.selectedStartDate = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date
-        GetJobCostingSettings.selectedEndDate = CType(Me, frmRGJobCosting).SrPeriodSel.dtpEnd.Value.Date
+        GetJobCostingSettings.selectedStartDate = Me.SrPeriodSel.dtpStart.Value.Date
+        GetJobCostingSettings.selectedEndDate = Me.SrPeriodSel.dtpEnd.Value.Date
         GetJobCostingSettings.selectedSites = SelSites
         ' Captured when the settings are built, not when the report is run later.
         GetJobCostingSettings.localDateTime = Now
 
-        GetJobCostingSettings.showJobNumber = CType(Me, frmRGJobCosting).chkShowJobNumber.Checked
-        GetJobCostingSettings.showDepartment = CType(Me, frmRGJobCosting).chkDept.Checked
-        GetJobCostingSettings.showRole = CType(Me, frmRGJobCosting).chkRole.Checked
-        GetJobCostingSettings.showPaidValues = CType(Me, frmRGJobCosting).chkShowPaidValues.Checked
-        GetJobCostingSettings.showShifts = CType(Me, frmRGJobCosting).chkShowShifts.Checked
-        GetJobCostingSettings.showAllHours = CType(Me, frmRGJobCosting).chkShowAllHours.Checked
+        GetJobCostingSettings.showJobNumber = Me.chkShowJobNumber.Checked
+        GetJobCostingSettings.showDepartment = Me.chkDept.Checked
+        GetJobCostingSettings.showRole = Me.chkRole.Checked
+        GetJobCostingSettings.showPaidValues = Me.chkShowPaidValues.Checked
+        GetJobCostingSettings.showShifts = Me.chkShowShifts.Checked
+        GetJobCostingSettings.showAllHours = Me.chkShowAllHours.Checked
 
         ' Surname-first is true only when that radio button is chosen.
-        GetJobCostingSettings.showSurnameFirst = CType(rdSurnameFirstName, RadioButton).Checked
+        GetJobCostingSettings.showSurnameFirst = rdSurnameFirstName.Checked
 
-        GetJobCostingSettings.selectedDepartments = CType(Me, frmRGJobCosting).SrDepts.SelectedDept
-        GetJobCostingSettings.selectedRoles = CType(Me, frmRGJobCosting).SrRoles.SelectedRole
+        GetJobCostingSettings.selectedDepartments = Me.SrDepts.SelectedDept
+        GetJobCostingSettings.selectedRoles = Me.SrRoles.SelectedRole
 
         GetJobCostingSettings.isPayroll = _comodMain.IsPayroll
-        GetJobCostingSettings.includeIncompleteTimesheet = CType(Me, frmRGJobCosting).chkIncludeIncompleteTS.Checked
-        GetJobCostingSettings.viewMode = CType(CType(Me, frmRGJobCosting).Viewmode, clRGJobCosting.eViewMode)
-        GetJobCostingSettings.selectedStaff = CType(Me, frmRGJobCosting).SrStaffSel.SelectedStaff
+        GetJobCostingSettings.includeIncompleteTimesheet = Me.chkIncludeIncompleteTS.Checked
+        GetJobCostingSettings.viewMode = CType(Me.Viewmode, clRGJobCosting.eViewMode)
+        GetJobCostingSettings.selectedStaff = Me.SrStaffSel.SelectedStaff
 
         ' Department costing applies only when the global role costing setting equals Nothing and
         ' the ByDepartment setting is on. Role costing is set when either role flag is on.
         GetJobCostingSettings.jobCostByDepartment = ((_comodFiles.GlobalSettings.JobCostByRole = Nothing) And _comodFiles.GlobalSettings.MYOB.ByDepartment)
         GetJobCostingSettings.jobCostByRole = (_comodFiles.GlobalSettings.JobCostByRole Or _comodFiles.GlobalSettings.MYOB.ByRole)
 
-        GetJobCostingSettings.backFillFromRoster = CType(Me, frmRGJobCosting).chkBackfillFromRoster.Checked
-        GetJobCostingSettings.includeNonPayrollStaff = CType(Me, frmRGJobCosting).chkNonPayrollStaff.Checked
-        GetJobCostingSettings.includePayrollStaff = CType(Me, frmRGJobCosting).chkIncludePayrollStaff.Checked
-        GetJobCostingSettings.inclideNonTerminatedStaff = CType(Me, frmRGJobCosting).chknonterminated.Checked
+        GetJobCostingSettings.backFillFromRoster = Me.chkBackfillFromRoster.Checked
+        GetJobCostingSettings.includeNonPayrollStaff = Me.chkNonPayrollStaff.Checked
+        GetJobCostingSettings.includePayrollStaff = Me.chkIncludePayrollStaff.Checked
+        GetJobCostingSettings.inclideNonTerminatedStaff = Me.chknonterminated.Checked
         ' Per-site loading is the slow part, and it runs after every other setting has been
         ' captured.
         GetJobCostingSettings.data = GetJobCostingData(SelSites)
@@ -655,19 +655,19 @@ Public Class frmRGJobCosting
                 If Not siteData.ContainsKey(siteIndex) Then
                     siteData.Add(siteIndex, New clRGJobCosting.JobCostingSiteRelatedData)
                 End If
-                siteData(siteIndex).siteTimesheets = WLRequestsAPI.Site_ListOfTimeSheets(Me, CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date, CType(Me, frmRGJobCosting).SrPeriodSel.dtpEnd.Value.Date, False, False, CType(Me, frmRGJobCosting).chkIncludeIncompleteTS.Checked)
+                siteData(siteIndex).siteTimesheets = WLRequestsAPI.Site_ListOfTimeSheets(Me, Me.SrPeriodSel.dtpStart.Value.Date, Me.SrPeriodSel.dtpEnd.Value.Date, False, False, Me.chkIncludeIncompleteTS.Checked)
 
                 ' In timesheet mode the roster window starts at the later of the report start and 14
                 ' days before now. Example: run on day 20 with a start of day 1, it starts on day 6;
                 ' with a start of day 10, it starts on day 10. In roster mode it is the report start.
-                Dim rosterStartDate As Date = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date
-                If CType(Me, frmRGJobCosting).Viewmode = frmRGJobCosting.eViewMode.Timesheet Then
+                Dim rosterStartDate As Date = Me.SrPeriodSel.dtpStart.Value.Date
+                If Me.Viewmode = frmRGJobCosting.eViewMode.Timesheet Then
                     rosterStartDate = Now.AddDays(-14)
-                    If System.DateTime.Compare(CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date, rosterStartDate) > 0 Then
-                        rosterStartDate = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value.Date
+                    If System.DateTime.Compare(Me.SrPeriodSel.dtpStart.Value.Date, rosterStartDate) > 0 Then
+                        rosterStartDate = Me.SrPeriodSel.dtpStart.Value.Date
                     End If
                 End If
-                siteData(siteIndex).siteRosters = WLRequestsAPI.Site_ListOfRosters(CType(Me, Form), rosterStartDate, CType(Me, frmRGJobCosting).SrPeriodSel.dtpEnd.Value.Date)
+                siteData(siteIndex).siteRosters = WLRequestsAPI.Site_ListOfRosters(Me, rosterStartDate, Me.SrPeriodSel.dtpEnd.Value.Date)
                 siteData(siteIndex).sitePayGroups = WLRequestsAPI.Site_PayGroups(Me)
                 siteData(siteIndex).customisedAwards = WLRequestsAPI.Site_CustomisedAward(Me)
                 siteData(siteIndex).siteStaffList = WLRequestsAPI.Site_Stafflist
@@ -707,15 +707,15 @@ Public Class frmRGJobCosting
         Dim FirstDay As Date
 
         TitleName = BaseReportName
-        FirstDay = CType(Me, frmRGJobCosting).SrPeriodSel.dtpStart.Value
+        FirstDay = Me.SrPeriodSel.dtpStart.Value
 
         TitleStart = FirstDay.ToString("dd/MM/yy")
 
-        FirstDay = CType(Me, frmRGJobCosting).SrPeriodSel.dtpEnd.Value
+        FirstDay = Me.SrPeriodSel.dtpEnd.Value
 
         TitleEnd = FirstDay.ToString("dd/MM/yy")
 
-        ReportTitle = TitleName & " for the period " & TitleStart & " to " & TitleEnd & If(CType(Me, frmRGJobCosting).chkIncludeIncompleteTS.Checked, " including incomplete timesheets", "")
+        ReportTitle = TitleName & " for the period " & TitleStart & " to " & TitleEnd & If(Me.chkIncludeIncompleteTS.Checked, " including incomplete timesheets", "")
     End Sub
 
     ''' <summary>

@@ -189,7 +189,7 @@ Public Class frmRGPayGroupSelection
         For ri = 1 To LastRowIndex
             If grdPayGroups.Rows(ri).IsNode = False Then
                 If f.Rows(ri).Visible Then
-                    f(ri, 1) = CBool(chkToggle.Checked)
+                    f(ri, 1) = chkToggle.Checked
                 End If
             End If
         Next

@@ -34,8 +34,8 @@ Public Class frmRGPaysSummary
     AddCollectorToStep(intStep, frmDepts, DockStyle.Fill)
 
     AddHandler Me.ReportReady, AddressOf SetReportGridStyle
-    AddHandler DirectCast(Me.frmSites, frmRGSiteListSelection).GridSelectionChanged, AddressOf SiteGridChanged
-    AddHandler DirectCast(Me.frmDepts, frmRGDeptSelection).ucchkSelDept.CheckedChanged, AddressOf LoadDepts
+    AddHandler Me.frmSites.GridSelectionChanged, AddressOf SiteGridChanged
+    AddHandler Me.frmDepts.ucchkSelDept.CheckedChanged, AddressOf LoadDepts
   End Sub
 
   Public Overrides Function ValidTabInfo(ByVal TabIndex As Integer) As Boolean
@@ -107,7 +107,7 @@ Public Class frmRGPaysSummary
         frmDepts.SiteList = frmSites.SelectedSitesGarviDexList
       End If
     Else
-      DirectCast(frmDepts, frmRGDeptSelection).ucchkSelDept(False) = False
+      frmDepts.ucchkSelDept(False) = False
     End If
   End Sub
 

@@ -168,9 +168,9 @@ Partial Public Class frmRGSalesAndWagesGraphs
 
         ReportName = BaseReportName
 
-        StartDate = CDate(_dateRangeSelection.dtpStart.Value)
+        StartDate = _dateRangeSelection.dtpStart.Value
         SlaceDateStart = StartDate.ToString(StringTable.StringTable.GetMessageText(17108))
-        EndDate = CDate(_dateRangeSelection.dtpEnd.Value)
+        EndDate = _dateRangeSelection.dtpEnd.Value
         SlaceDateEnd = EndDate.ToString(StringTable.StringTable.GetMessageText(17108))
         ' Chr maps 150 through the system ANSI code page to build the separator between the two
         ' dates.

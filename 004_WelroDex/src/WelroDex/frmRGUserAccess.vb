@@ -43,12 +43,12 @@ Public Class frmRGUserAccess
             cell1 = Me.Rows(a).Cells(b)
             cell2 = Me.Rows(a - 1).Cells(b)
 
-            If CType(cell1, DataGridViewCell).Value Is CType(cell2, DataGridViewCell).Value Then
+            If cell1.Value Is cell2.Value Then
                 EqualBelow = True
-            ElseIf CType(cell1, DataGridViewCell).Value Is Nothing OrElse CType(cell2, DataGridViewCell).Value Is Nothing Then
+            ElseIf cell1.Value Is Nothing OrElse cell2.Value Is Nothing Then
                 EqualBelow = False
             Else
-                EqualBelow = CType(cell1, DataGridViewCell).Value.ToString() = CType(cell2, DataGridViewCell).Value.ToString()
+                EqualBelow = cell1.Value.ToString() = cell2.Value.ToString()
             End If
 
         End Function
