@@ -127,7 +127,7 @@ Partial Public Class frmOnboardingConfig
 
         For Each entry In [Enum].GetValues(GetType(UserPrompt.eOnboardingInputTypes))
             ' Each colon is shown as a double quote.
-            dic.Add(entry, _formatUtils.FormalCase(entry.ToString).Replace(":", Chr(34)))
+            dic.Add(entry, _formatUtils.FormalCase(entry.ToString).Replace(":", ControlChars.Quote))
         Next
         With Me.cmbPromptType
             ' Unbinding first lets the member names apply before the new list binds.
