@@ -382,7 +382,7 @@ Partial Public Class Core
             Return True
         End If
         ' Empty entries are dropped, so CRLF and LF line endings both give the same two lines.
-        Dim s As String() = outError.Split({Chr(13), Chr(10)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim s As String() = outError.Split({ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         If s.Length > 1 AndAlso s(0).ToUpper = "PERMANENT REDIRECT" Then
             outAuthURL = s(1)
             outError = ""
@@ -415,7 +415,7 @@ Partial Public Class Core
             outAccessToken = ot.AccessToken
             Return True
         End If
-        Dim s As String() = outError.Split({Chr(13), Chr(10)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim s As String() = outError.Split({ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         If s.Length > 1 AndAlso s(0).ToUpper = "PERMANENT REDIRECT" Then
             outAuthURL = s(1)
             outError = ""
@@ -454,7 +454,7 @@ Partial Public Class Core
             outAccessToken = ot.AccessToken
             Return True
         End If
-        Dim s As String() = outError.Split({Chr(13), Chr(10)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim s As String() = outError.Split({ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         If s.Length > 1 AndAlso s(0).ToUpper = "PERMANENT REDIRECT" Then
             outAuthURL = MYOBAdvancedURL
             If Not outAuthURL.EndsWith("/") Then
@@ -498,7 +498,7 @@ Partial Public Class Core
             outAccessToken = ot.AccessToken
             Return True
         End If
-        Dim s As String() = outError.Split({Chr(13), Chr(10)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim s As String() = outError.Split({ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         If s.Length > 1 AndAlso s(0).ToUpper = "PERMANENT REDIRECT" Then
             outAuthURL = s(1)
             outError = ""
@@ -531,7 +531,7 @@ Partial Public Class Core
             outAccessToken = ot.AccessToken
             Return True
         End If
-        Dim s As String() = outError.Split({Chr(13), Chr(10)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim s As String() = outError.Split({ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         If s.Length > 1 AndAlso s(0).ToUpper = "PERMANENT REDIRECT" Then
             outAuthURL = s(1)
             outError = ""

@@ -33,7 +33,7 @@ Partial Public Class Core
         For i As Integer = 0 To SiteNames.Count - 1
             ' Site names are joined with tab characters, so a name that itself holds a tab would
             ' be split. An empty list sends an empty string.
-            Sites += If(i = 0, "", Chr(9)) & SiteNames(i)
+            Sites += If(i = 0, "", ControlChars.Tab) & SiteNames(i)
         Next
         Dim Query As Query = New Query("UpdateLevels", JSONSerialise(Of PayLevelItemKey, PayLevelItem)(False, "Key", Levels), _
                                        "UpdateLevelAutoChanges", JSONSerialise(Of String, PayLevelAutoChangeItem)(False, "Name", LevelAutoChange), _
@@ -56,7 +56,7 @@ Partial Public Class Core
         Dim Result As New Result(Of PayDetails)
         Dim Sites As String = ""
         For i As Integer = 0 To SiteNames.Count - 1
-            Sites += If(i = 0, "", Chr(9)) & SiteNames(i)
+            Sites += If(i = 0, "", ControlChars.Tab) & SiteNames(i)
         Next
         Dim Query As Query = New Query("UpdateLevels", JSONSerialise(Of PayLevelItemKey, PayLevelItem)(False, "Key", Levels), _
                                        "UpdateLevelAutoChanges", JSONSerialise(Of String, PayLevelAutoChangeItem)(False, "Name", LevelAutoChange), _

@@ -413,9 +413,9 @@ Partial Public Class Core
         .Replace("\\", "\") _
         .Replace("\""", """") _
         .Replace("\/", "/") _
-        .Replace("\n", Chr(10)) _
-        .Replace("\r", Chr(13)) _
-        .Replace("\t", Chr(9))
+        .Replace("\n", ControlChars.Lf) _
+        .Replace("\r", ControlChars.Cr) _
+        .Replace("\t", ControlChars.Tab)
   End Function
 
   ''' <summary>

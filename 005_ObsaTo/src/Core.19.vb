@@ -184,7 +184,7 @@ Partial Public Class Core
 		' Backslashes are doubled first, so the backslashes added by the later replacements
 		' are not doubled again.
 		Dim n As String = Name.Replace("\", "\\")
-		n = n.Replace(Chr(34), "\" & Chr(34))
+		n = n.Replace(ControlChars.Quote, "\" & ControlChars.Quote)
 		n = n.Replace("/", "\/")
 		n = n.Replace(vbLf, "\n")
 		n = n.Replace(vbCr, "\r")
@@ -199,7 +199,7 @@ Partial Public Class Core
 		Next
 		' Names are quoted only when they contain a dot or a space. All other names are
 		' written without quotes.
-		If n.Contains(".") OrElse n.Contains(" ") Then Return Chr(34) & n & Chr(34)
+		If n.Contains(".") OrElse n.Contains(" ") Then Return ControlChars.Quote & n & ControlChars.Quote
 		Return n
 	End Function
 	Public Function UnescapeJSONStringValue(ByVal Value As String) As String
@@ -211,7 +211,7 @@ Partial Public Class Core
 			' Escapes not listed here, such as \b, are kept as written, as is a trailing lone
 			' backslash.
 			Select Case s(idx + 1)
-				Case Chr(34), "/"c, "\"c
+				Case ControlChars.Quote, "/"c, "\"c
 					' Dropping the backslash leaves the escaped character at idx. Restarting
 					' the search at idx + 1 stops an escaped backslash from starting a new
 					' escape, so \\n becomes \n, not a line feed.
@@ -356,18 +356,18 @@ ContinueRecursing:
 	
 	''' <summary>
 	''' Does not consume the returned character; it stays in outLastCharRead. Null characters
-	''' count as whitespace. At end of stream it returns ChrW(0) and outLastCharRead is Nothing.
+	''' count as whitespace. At end of stream it returns ControlChars.NullChar and outLastCharRead is Nothing.
 	''' </summary>
 	Private Shared Function GetNextNonWhitespaceChar(ByVal FromStream As IO.Stream, ByRef outLastCharRead As Char?) As Char
 		While outLastCharRead.HasValue
 			Select Case outLastCharRead.Value
-				Case " "c, CHAR_TAB, CHAR_CR, CHAR_LF, ChrW(0)
+				Case " "c, CHAR_TAB, CHAR_CR, CHAR_LF, ControlChars.NullChar
 					outLastCharRead = ReadUnicode(FromStream)
 				Case Else
 					Return outLastCharRead.Value
 			End Select
 		End While
-		Return ChrW(0)
+		Return ControlChars.NullChar
 	End Function
 	''' <summary>
 	''' Moves past the current character first, then stops on the next non-whitespace one.
@@ -384,7 +384,7 @@ ContinueRecursing:
 				Case Match
 					If AndAdvancePastIt Then GetNextNonWhitespaceCharAfterThis(FromStream, outLastCharRead)
 					Exit While
-				Case " "c, CHAR_TAB, CHAR_CR, CHAR_LF, ChrW(0)
+				Case " "c, CHAR_TAB, CHAR_CR, CHAR_LF, ControlChars.NullChar
 					outLastCharRead = ReadUnicode(FromStream)
 				Case Else
 					Throw New Exception("Invalid JSON: Expected '" & Match & "' but found '" & outLastCharRead & "' instead")

@@ -7,8 +7,8 @@ Partial Public Class Core
 
     ' Repeats START_ISODATE, START_OBJECTID in Core.vb (lines 9-17).
 #If False Then
-    Private Const START_ISODATE As String = "ISODATE(" & Chr(34)
-    Private Const START_OBJECTID As String = "OBJECTID(" & Chr(34)
+    Private Const START_ISODATE As String = "ISODATE(" & ControlChars.Quote
+    Private Const START_OBJECTID As String = "OBJECTID(" & ControlChars.Quote
 #End If
 
 
@@ -59,7 +59,7 @@ Partial Public Class Core
                             InEscape = False
                         Else
                             Select Case outLastCharRead.Value
-                                Case Chr(34)
+                                Case ControlChars.Quote
                                     ' Skips past the closing quote so the caller sees the
                                     ' following delimiter in outLastCharRead.
                                     GetNextNonWhitespaceCharAfterThis(FromStream, outLastCharRead)
@@ -178,7 +178,7 @@ Partial Public Class Core
                             InEscape = False
                         Else
                             Select Case outLastCharRead.Value
-                                Case Chr(34)
+                                Case ControlChars.Quote
                                     GetNextNonWhitespaceCharAfterThis(FromStream, outLastCharRead)
 
                                     ' Whitespace is allowed between the closing quote and ')'.
@@ -206,7 +206,7 @@ Partial Public Class Core
                             InEscape = False
                         Else
                             Select Case outLastCharRead.Value
-                                Case Chr(34)
+                                Case ControlChars.Quote
                                     GetNextNonWhitespaceCharAfterThis(FromStream, outLastCharRead)
 
                                     If outLastCharRead.Value <> ")"c Then Throw New Exception("Invalid JSON: Expected ')' at end of ISODate but found '" & outLastCharRead.ToString & "' instead")
@@ -281,7 +281,7 @@ Partial Public Class Core
                                     Dim s2 As String = s.ToString
                                     ' Quotes are removed only when they surround the whole text.
                                     ' An empty value reaches Convert.ToInt64 and throws there.
-                                    If s2.StartsWith(Chr(34)) AndAlso s2.EndsWith(Chr(34)) Then
+                                    If s2.StartsWith(ControlChars.Quote) AndAlso s2.EndsWith(ControlChars.Quote) Then
                                         s2 = s2.Substring(1, s2.Length - 2)
                                     End If
 
@@ -316,7 +316,7 @@ Partial Public Class Core
                         '-- Ignore whitespaces
                         FoundTypeIndicator = False
 
-                    Case Chr(34)
+                    Case ControlChars.Quote
                         '-- String value
                         ValueType = JSONParser.JSONValue.Type.STRING
                         s = New StringBuilder

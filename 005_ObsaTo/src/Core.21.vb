@@ -8,8 +8,8 @@ Partial Public Class Core
 
     ' Repeats START_ISODATE, START_OBJECTID in Core.vb (lines 9-17).
 #If False Then
-    Private Const START_ISODATE As String = "ISODATE(" & Chr(34)
-    Private Const START_OBJECTID As String = "OBJECTID(" & Chr(34)
+    Private Const START_ISODATE As String = "ISODATE(" & ControlChars.Quote
+    Private Const START_OBJECTID As String = "OBJECTID(" & ControlChars.Quote
 #End If
 
     ''' <summary>
@@ -212,7 +212,7 @@ Partial Public Class Core
                             Case ")"c
                                 GetNextNonWhitespaceCharAfterThis(FromStream, outLastCharRead)
                                 Dim sValue = oBuilder.ToString()
-                                If sValue.StartsWith(Chr(34)) AndAlso sValue.EndsWith(Chr(34)) Then sValue = sValue.Substring(1, sValue.Length - 2)
+                                If sValue.StartsWith(ControlChars.Quote) AndAlso sValue.EndsWith(ControlChars.Quote) Then sValue = sValue.Substring(1, sValue.Length - 2)
                                 ' Convert.ToInt64 throws on an empty value, a non-numeric value,
                                 ' or one outside the Int64 range.
                                 Return Convert.ToInt64(sValue)
@@ -237,11 +237,11 @@ Partial Public Class Core
                 ' Upper-casing makes keyword detection case-insensitive. It also explains why the
                 ' prefix loops compare UCase of each character.
                 Select Case outLastCharRead.ToString().ToUpper()
-                    Case " ", Chr(9), Chr(13), Chr(10)
+                    Case " ", ControlChars.Tab, ControlChars.Cr, ControlChars.Lf
                         ' whitespace, wait for next char
                         bValueTypeDetected = False
 
-                    Case Chr(34)   ' "
+                    Case ControlChars.Quote   ' "
                         oValueType = JSONValue.Type.STRING
                         oBuilder = New StringBuilder()
 

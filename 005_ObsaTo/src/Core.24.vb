@@ -91,9 +91,9 @@ Partial Public Class Core
       Dim sTemp As String = CStr(Value).Replace("\", "\\")
       sTemp = sTemp.Replace("""", "\""")
       sTemp = sTemp.Replace("/", "\/")
-      sTemp = sTemp.Replace(ChrW(10), "\n")
-      sTemp = sTemp.Replace(ChrW(13), "\r")
-      sTemp = sTemp.Replace(ChrW(9), "\t")
+      sTemp = sTemp.Replace(ControlChars.Lf, "\n")
+      sTemp = sTemp.Replace(ControlChars.Cr, "\r")
+      sTemp = sTemp.Replace(ControlChars.Tab, "\t")
       For i As Integer = sTemp.Count - 1 To 0 Step -1
         ' Only code points above 255 are escaped; characters 128 to 255 are written as they are.
         If AscW(sTemp(i)) > 255 Then
@@ -341,7 +341,7 @@ Partial Public Class Core
         Return False
       End Try
     Else
-      outResponse.Split(New [Char]() {ChrW(13), ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+      outResponse.Split(New [Char]() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
       outError = outResponse
       Return False
     End If
@@ -372,7 +372,7 @@ Partial Public Class Core
         Return False
       End Try
     Else
-      outResponse.Split(New [Char]() {ChrW(13), ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+      outResponse.Split(New [Char]() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
       outError = outResponse
       Return False
     End If
@@ -402,7 +402,7 @@ Partial Public Class Core
         Return False
       End Try
     Else
-      outResponse.Split(New [Char]() {ChrW(13), ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+      outResponse.Split(New [Char]() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
       outError = outResponse
       Return False
     End If

@@ -431,7 +431,7 @@ Public Module modJSONParser
             End If
 
             ' A trailing comma before '}' is accepted, since the next pair read returns Nothing on
-            ' '}'. Chr(0), the default of an unset Char, counts as a separator.
+            ' '}'. ControlChars.NullChar, the default of an unset Char, counts as a separator.
             Select Case nextChar
                 Case " "c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf, ","c, Nothing
                     'Keep trying to read more JSONPairs until we reach a }
@@ -942,8 +942,8 @@ Public Module modJSONParser
                                     'Preserve value, skip past terminating char and any white spaces
                                     outNextChar = ReadUnicode(FromStream)
                                     If outNextChar.HasValue Then
-                                        ' Chr(0) is skipped here as well as whitespace.
-                                        While {" ", vbTab, vbCr, vbLf, Chr(0)}.Contains(outNextChar.Value)
+                                        ' ControlChars.NullChar is skipped here as well as whitespace.
+                                        While {" ", vbTab, vbCr, vbLf, ControlChars.NullChar}.Contains(outNextChar.Value)
                                             outNextChar = ReadUnicode(FromStream)
 
                                             If outNextChar.HasValue = False Then

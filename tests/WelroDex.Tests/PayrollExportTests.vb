@@ -495,7 +495,7 @@ Public Class PayrollExportTests
             Dim events = VcalFile(dir, False, True).Split({"BEGIN:VEVENT"}, StringSplitOptions.None).Skip(1).ToArray
 
             Assert.Single(events)
-            Assert.Contains("Annual Leave", events(0).Split({"SUMMARY:"}, StringSplitOptions.None)(1).Split(ChrW(10))(0))
+            Assert.Contains("Annual Leave", events(0).Split({"SUMMARY:"}, StringSplitOptions.None)(1).Split(ControlChars.Lf)(0))
             Assert.Contains("DTSTART:20250305T090000", events(0))
             Assert.Contains("DTEND:20250305T170000", events(0))
         Finally

@@ -510,7 +510,7 @@ Friend Partial Class DepartmentSetupForm
 
         ' DefaultButton2 makes Cancel the default button. Any result other than Cancel deletes the
         ' row.
-        If MessageDialogs.MessageBoxCompat.ShowMessage(Me, Chr(34) & Me.lvwDepartments.SelectedItems(0).Text & Chr(34) & vbNewLine & _
+        If MessageDialogs.MessageBoxCompat.ShowMessage(Me, ControlChars.Quote & Me.lvwDepartments.SelectedItems(0).Text & ControlChars.Quote & vbNewLine & _
             vbNewLine & "Delete this department?", _
             MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, Nothing) = DialogResult.Cancel Then Exit Sub
 

@@ -55,7 +55,7 @@ Partial Friend Class StaffListForm
 
                 ' Line layout is Surname, comma, FirstName, 112 tab characters, the optional
                 ' comma, the rate, two commas and CRLF.
-                sNames = sNames & IIf(sNames = "", "", "") & AllStaff.Items(iIndexInStaffList).Surname & "," & AllStaff.Items(iIndexInStaffList).FirstName & New String(ControlChars.Tab, 112) & IIf(bIncludeFlag, ",", "") & sHourlyRate & "," & "," & Chr(13) & Chr(10)
+                sNames = sNames & IIf(sNames = "", "", "") & AllStaff.Items(iIndexInStaffList).Surname & "," & AllStaff.Items(iIndexInStaffList).FirstName & New String(ControlChars.Tab, 112) & IIf(bIncludeFlag, ",", "") & sHourlyRate & "," & "," & vbCrLf
             End If
         Next
 

@@ -241,12 +241,12 @@ Public Class ClickSend
 
             ' Every field is escaped and sent as a JSON string, including the phone number.
             Dim JsonBody As String = "{" & _
-                "" & Chr(34) & "username" & Chr(34) & ":" & Chr(34) & modJSONParser.EscapeJSONStringValue(Username) & Chr(34) & "," & _
-                "" & Chr(34) & "user_pass" & Chr(34) & ":" & Chr(34) & modJSONParser.EscapeJSONStringValue(Password) & Chr(34) & "," & _
-                "" & Chr(34) & "email" & Chr(34) & ":" & Chr(34) & modJSONParser.EscapeJSONStringValue(Email) & Chr(34) & "," & _
-                "" & Chr(34) & "phone" & Chr(34) & ":" & Chr(34) & modJSONParser.EscapeJSONStringValue(Phone) & Chr(34) & "," & _
-                "" & Chr(34) & "first_name" & Chr(34) & ":" & Chr(34) & modJSONParser.EscapeJSONStringValue(FirstName) & Chr(34) & "," & _
-                "" & Chr(34) & "last_name" & Chr(34) & ":" & Chr(34) & modJSONParser.EscapeJSONStringValue(LastName) & Chr(34) & _
+                "" & ControlChars.Quote & "username" & ControlChars.Quote & ":" & ControlChars.Quote & modJSONParser.EscapeJSONStringValue(Username) & ControlChars.Quote & "," & _
+                "" & ControlChars.Quote & "user_pass" & ControlChars.Quote & ":" & ControlChars.Quote & modJSONParser.EscapeJSONStringValue(Password) & ControlChars.Quote & "," & _
+                "" & ControlChars.Quote & "email" & ControlChars.Quote & ":" & ControlChars.Quote & modJSONParser.EscapeJSONStringValue(Email) & ControlChars.Quote & "," & _
+                "" & ControlChars.Quote & "phone" & ControlChars.Quote & ":" & ControlChars.Quote & modJSONParser.EscapeJSONStringValue(Phone) & ControlChars.Quote & "," & _
+                "" & ControlChars.Quote & "first_name" & ControlChars.Quote & ":" & ControlChars.Quote & modJSONParser.EscapeJSONStringValue(FirstName) & ControlChars.Quote & "," & _
+                "" & ControlChars.Quote & "last_name" & ControlChars.Quote & ":" & ControlChars.Quote & modJSONParser.EscapeJSONStringValue(LastName) & ControlChars.Quote & _
             "}"
 
             Dim hRequest As HttpWebRequest = Owner.CreateRequestPostBody("rest.clicksend.com/v3/accounts/users.json", JsonBody)

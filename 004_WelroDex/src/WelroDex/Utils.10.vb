@@ -232,8 +232,8 @@ Namespace WelroDex
             Dim sFileSysName As String
             Dim strInfo() As String
 
-            sVolName = New String(ChrW(0), 255)
-            sFileSysName = New String(ChrW(0), 255)
+            sVolName = New String(ControlChars.NullChar, 255)
+            sFileSysName = New String(ControlChars.NullChar, 255)
 
             ' Five slots, but only 1 to 3 are filled below. Slots 0 and 4 stay Nothing.
             ReDim strInfo(4)

@@ -35,10 +35,10 @@ Partial Public Class Utils
                 Dim cr = Textwidth(c1grid, "12345678901234567890//1234567890")
                 Dim fc As Integer = cr.Width \ 10
                 Dim pad As Integer = CInt((pw - tw) / 2) / fc
-                .Header = Chr(12) & title
+                .Header = ControlChars.FormFeed & title
             Else
                 .Header = Space(5) & title
-                .Header = Chr(12) & title
+                .Header = ControlChars.FormFeed & title
             End If
 
             ' This is set in both branches, so portrait is applied here when LandScape is False.
@@ -99,7 +99,7 @@ Partial Public Class Utils
         GetUserName(User, UserLen)
         ' The API writes the name followed by a null character, so everything from that character
         ' on is leftover padding from the 50-space buffer and is cut off here.
-        GetUserName = User.Substring(0, User.IndexOf(Chr(0)))
+        GetUserName = User.Substring(0, User.IndexOf(ControlChars.NullChar))
 
     End Function
 

@@ -88,11 +88,11 @@ Public Class frmCreateRole
         chAsc = e.KeyChar
 
         If Not ((chAsc >= "a"c AndAlso chAsc <= "z"c) OrElse (chAsc >= "A"c AndAlso chAsc <= "Z"c) OrElse (chAsc >= "0"c AndAlso chAsc <= "9"c) OrElse _
-                chAsc = " "c OrElse chAsc = "["c OrElse chAsc = "]"c OrElse chAsc = "("c OrElse chAsc = ")"c OrElse chAsc = "-"c OrElse chAsc = "#"c OrElse chAsc = ChrW(8)) _
+                chAsc = " "c OrElse chAsc = "["c OrElse chAsc = "]"c OrElse chAsc = "("c OrElse chAsc = ")"c OrElse chAsc = "-"c OrElse chAsc = "#"c OrElse chAsc = ControlChars.Back) _
                 Then
-            ' Any key outside letters, digits, space and [ ] ( ) - # is swallowed; ChrW(8) is kept
+            ' Any key outside letters, digits, space and [ ] ( ) - # is swallowed; ControlChars.Back is kept
             ' so Backspace still deletes.
-            chAsc = Chr(0)
+            chAsc = ControlChars.NullChar
             e.KeyChar = chAsc
             e.Handled = True
             Beep()

@@ -41,7 +41,7 @@ Partial Public Class frmImportMeridianStaff_API
         Dim strStrings(), strReturn() As String
         Dim intCount, intEnd As Integer
 
-        strStrings = strString.Split(Chr(34))
+        strStrings = strString.Split(ControlChars.Quote)
 
         strReturn = Nothing
 

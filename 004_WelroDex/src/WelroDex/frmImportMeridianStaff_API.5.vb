@@ -22,7 +22,7 @@ Partial Public Class frmImportMeridianStaff_API
         For i As Integer = 0 To strE2Cards.Count - 1
             ' Splitting on the double quote puts the first quoted value in element 1, so x"North"y
             ' gives North. A card with no quote counts as Nonjob Activity.
-            Dim sArr() As String = strE2Cards(i).Split(Chr(34))
+            Dim sArr() As String = strE2Cards(i).Split(ControlChars.Quote)
 
             If sArr.Length > 1 Then
                 ' Duplicates are dropped, and sites keep the order they first appear in.

@@ -88,7 +88,7 @@ Partial Public Class frmImportMeridianStaff_API
         Dim ColumnList() As String
 
         Column = ""
-        ColumnList = Row.Split(CChar(Chr(34)))
+        ColumnList = Row.Split(ControlChars.Quote)
 
         If ColumnList.Count = 1 Then
             AllColumns = Row.Split(","c)

@@ -194,7 +194,7 @@ Partial Public Class frmLorvoNoConfig
     End Sub
 
     ''' <summary>
-    ''' A value of Chr(0) turns masking off. PasswordChar has no effect while Multiline is True, so
+    ''' A value of ControlChars.NullChar turns masking off. PasswordChar has no effect while Multiline is True, so
     ''' a masked box must stay single-line.
     ''' </summary>
     Friend Shared Sub SetTextBoxPasswordChar(target As Object, value As Char)

@@ -445,8 +445,8 @@ Public Class frmRoles
 
     Private Sub grdRoles_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdRoles.KeyPress
 
-        ' Allows letters, digits, space, [ ] ( ) - # and backspace (ChrW(8)). Every other key is
-        ' blanked to ChrW(0) and beeps. This applies to typing in any grid cell.
+        ' Allows letters, digits, space, [ ] ( ) - # and backspace (ControlChars.Back). Every other key is
+        ' blanked to ControlChars.NullChar and beeps. This applies to typing in any grid cell.
         Select Case e.KeyChar
             Case "a"c To "z"c
 
@@ -454,11 +454,11 @@ Public Class frmRoles
 
             Case "0"c To "9"c
 
-            Case " "c, "["c, "]"c, "("c, ")"c, "-"c, "#"c, ChrW(8)
+            Case " "c, "["c, "]"c, "("c, ")"c, "-"c, "#"c, ControlChars.Back
 
             Case Else
                 'Suppress any other key and beep
-                e.KeyChar = ChrW(0)
+                e.KeyChar = ControlChars.NullChar
                 e.Handled = True
                 Beep()
         End Select

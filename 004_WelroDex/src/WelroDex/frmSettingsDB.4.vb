@@ -682,10 +682,10 @@ Partial Public Class frmSettingsDB
                     lblMyMYOBEmail.Left -= 8
                     lblMyMYOBPassword.Text = StringTable.StringTable.GetMessageText(392994)
                     lblMyMYOBPassword.Left -= 4
-                    ' Both settings must be cleared. A PasswordChar of ChrW(0) means no mask, but
+                    ' Both settings must be cleared. A PasswordChar of ControlChars.NullChar means no mask, but
                     ' UseSystemPasswordChar would still mask the text if left on. Afterwards this
                     ' field shows what is typed.
-                    txtMyMYOBPassword.PasswordChar = ChrW(0)
+                    txtMyMYOBPassword.PasswordChar = ControlChars.NullChar
                     txtMyMYOBPassword.UseSystemPasswordChar = False
                     txtMyMYOBPassword.Visible = True
                     lblUserId.Top = lblMyMYOBEmail.Top

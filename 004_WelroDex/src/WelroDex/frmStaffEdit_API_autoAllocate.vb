@@ -16,7 +16,7 @@ Partial Public Class frmStaffEdit_API
             ' so "Week 3" yields " 3", which converts to 3.
             iMoveWeek = FindShiftIndexForWeek(CType(cbTemplateName.Text.Substring(cbTemplateName.Text.IndexOf("Monday") + 5, cbTemplateName.Text.Length - (cbTemplateName.Text.IndexOf("Monday") + 5)), Integer))
 
-            If modMessageBox.Show(Me, "Do you want to overwrite the existing stored roster templates for " & cbTemplateName.SelectedItem & "?" & Chr(13) & Chr(13) &
+            If modMessageBox.Show(Me, "Do you want to overwrite the existing stored roster templates for " & cbTemplateName.SelectedItem & "?" & ControlChars.Cr & ControlChars.Cr &
             "This will delete existing rosters from your database.", "Confirm", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
 
                 ' When no template matches the week, nothing is removed, but the combo list is

@@ -6,9 +6,9 @@ Partial Public Class frmUserSetup
     ''' To Strip a string of certain Control Characters
     ''' </summary>
     Public Function StripCtlChars(ByVal fromString As String) As String
-        ' Only line feeds, Chr(10), are removed. Carriage returns stay, so "a" & vbCrLf & "b"
+        ' Only line feeds, ControlChars.Lf, are removed. Carriage returns stay, so "a" & vbCrLf & "b"
         ' becomes "a" & vbCr & "b".
-        Return Replace(fromString, Chr(10), "")
+        Return Replace(fromString, ControlChars.Lf, "")
     End Function
 
 End Class
