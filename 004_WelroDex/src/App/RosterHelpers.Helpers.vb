@@ -83,7 +83,7 @@ Partial Module RosterHelpers
     End Function
 
     ''' <summary>
-    ''' No code of the first commit says what this check does; like _comodMain.InvokeStartupRoutine
+    ''' No code in this repository says what this check does; like _comodMain.InvokeStartupRoutine
     ''' it stands for a left-out statement and runs the empty StartupTasks.RunStartupTask.
     ''' </summary>
     Friend Sub RunBackgroundCheck()

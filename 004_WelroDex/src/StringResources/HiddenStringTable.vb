@@ -1,4 +1,4 @@
-' Stands in for the program's hidden-string table and token resolver, which the first commit does not hold.
+' Stands in for the program's hidden-string table and token resolver, which this repository does not hold.
 ' Nothing is decoded: every text lookup returns String.Empty and every token lookup the default handle.
 
 Namespace StringTable

@@ -1,6 +1,6 @@
 Namespace WelroDex
 ''' <summary>
-''' The payroll window's message and title texts. Their resource file is not in the first commit,
+''' The payroll window's message and title texts. Their resource file is not in this repository,
 ''' so each text is empty (a title format of "" formats dates in the general form).
 ''' </summary>
 Friend Module ResStrings

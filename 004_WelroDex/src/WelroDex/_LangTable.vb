@@ -1,7 +1,7 @@
 Namespace WelroDex
 ''' <summary>
 ''' The language table's pieces of the roster warnings (the zVar_* texts and the period names).
-''' The table's texts are not in the first commit; as with the hidden-string layer, each piece
+''' The table's texts are not in this repository; as with the hidden-string layer, each piece
 ''' returns no text.
 ''' </summary>
 Public Module _LangTable

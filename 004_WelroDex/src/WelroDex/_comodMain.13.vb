@@ -1,6 +1,6 @@
 Namespace WelroDex
 Partial Public Module _comodMain
-    ' The second meal column's name is a hidden text of the first commit and is not rebuilt: it
+    ' The second meal column's name is a hidden text and is not rebuilt: it
     ' stays empty, so only the "BRK" column counts as a meal column.
     Private ReadOnly sHSRs As String = String.Empty
 

@@ -185,7 +185,7 @@ Public Class clAccess
     Private mUserType As SecurityUtilsv2_0.UserType
     ''' <summary>
     ''' The words a user's list entry shows between the name and the e-mail address. Its text is not
-    ''' in the first commit, so the entry shows the two side by side.
+    ''' in this repository, so the entry shows the two side by side.
     ''' </summary>
     Public Shared ReadOnly ViewLoginHistoryPhrase As String = String.Empty
 

@@ -508,7 +508,7 @@ RETURN_FALSE:
 
     ''' <summary>
     ''' The awards page's pay-category type names that count as leave in Write_Timesheet. They are
-    ''' hidden texts of the first commit and are not rebuilt: they stay empty.
+    ''' hidden texts and are not rebuilt: they stay empty.
     ''' </summary>
     Private NotInheritable Class pgeAwards
         Public Shared ReadOnly PayCatType As String = String.Empty

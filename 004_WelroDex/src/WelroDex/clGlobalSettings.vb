@@ -154,7 +154,7 @@ Namespace WelroDex
     End Class
     <Serializable()> Public Class MyobSettings
         ' The marker that opens a centralised payroll item's category ("marker~code~grouping") is a
-        ' hidden text of the first commit and is not rebuilt: it stays empty.
+        ' hidden text and is not rebuilt: it stays empty.
         Public Shared ReadOnly sCentralisedPayrollItem As String = String.Empty
 
         Sub New()

@@ -89,7 +89,7 @@ Partial Public Class clsFormWrappers
         Dim _pendingItems As New List(Of String)
         Dim _reportFilter As String = ""
         Dim _columnNames As New List(Of String)
-        ''' <summary>The report's status label, which it hides on load; its designer part is not in the first commit.</summary>
+        ''' <summary>The report's status label, which it hides on load; its designer part is not in this repository.</summary>
         Friend WithEvents lblCurrentStatus As New System.Windows.Forms.Label
 
         Public Sub New()

@@ -307,8 +307,8 @@ Partial Public Class frmPayroll_API
     Private Shared ReadOnly sPayrollEmployeeDetailsAPIPrefix As String = Global.StringTable.StringTable.GetMessageText(176860)
     Private Shared ReadOnly sPayrollEmployeeNodeIDStart As String = Global.StringTable.StringTable.GetMessageText(336970)
     Private Shared ReadOnly sNoEmployeeDetailsFor As String = Global.StringTable.StringTable.GetMessageText(336988)
-    ' The learner's permit expiry date that active employees carry by default is a hidden text of
-    ' the first commit and is not rebuilt: it stays empty.
+    ' The learner's permit expiry date that active employees carry by default is a hidden text
+    ' and is not rebuilt: it stays empty.
     Private Shared ReadOnly sDefaultLearnersPermitExpiryDate As String = String.Empty
 
 End Class

@@ -540,7 +540,7 @@ Namespace WelroDex
 
         End Sub
 
-        ' The welcome e-mail's sender, subject and wording are hidden texts of the first commit and
+        ' The welcome e-mail's sender, subject and wording are hidden texts and
         ' are not rebuilt: they stay empty.
         Private Shared ReadOnly WelcomeEmailFrom As String = String.Empty
         Private Shared ReadOnly WelcomeEmailSubject As String = String.Empty

@@ -8,7 +8,7 @@ Public Module modRosterPublishing
     Private Const SportalSiteExcludedSiteCode As String = "CustomerSitesList"
     ''' <summary>HasObject of a notification that carries no object.</summary>
     Private Const WINFALSE As String = "N"
-    ' The language-table texts of the publish notification are not in the first commit (the
+    ' The language-table texts of the publish notification are hidden (the
     ' hidden-string layer): they stay empty.
     Private ReadOnly LANG0050 As String = String.Empty
     Private ReadOnly LANG0061 As String = String.Empty

@@ -342,8 +342,8 @@ Partial Public Module modSportal
 
     Private AuditEmailTo As String
 
-    ' The portal's reporting database that holds the leave codes: its name is a hidden text of the
-    ' first commit and is not rebuilt, so it stays empty.
+    ' The portal's reporting database that holds the leave codes: its name is a hidden text
+    ' and is not rebuilt, so it stays empty.
     Private ReadOnly gReportingListName As String = String.Empty
 
     ''' <summary>Reads portal tables: runs the query on the portal and names the table it returns.</summary>

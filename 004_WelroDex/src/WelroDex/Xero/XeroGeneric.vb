@@ -5,8 +5,8 @@ Namespace WelroDex
 Public Module XeroGeneric
 
     ''' <summary>
-    ''' The key of the customised-award batch the day's cost is worked from. Its text is hidden in
-    ''' the first commit and not rebuilt; empty, it is the key every other caller of
+    ''' The key of the customised-award batch the day's cost is worked from. Its text is hidden and
+    ''' not rebuilt; empty, it is the key every other caller of
     ''' CustomisedAwardBatches.Items passes ("").
     ''' </summary>
     Public Const sBATCH_OTHER As String = ""
