@@ -30,11 +30,10 @@ namespace LorleDor.Gateway.xml
         }
 
         /// <summary>
-        /// XmlSerializer writes only public members, so this internal attribute property may be
-        /// left out of the serialized post.
+        /// Public, as Header writes only public attribute properties into the post.
         /// </summary>
         [XmlAttribute("NewPassword")]
-        internal string NewPassword { get { return _newPassword; } set { _newPassword = value; } }
+        public string NewPassword { get { return _newPassword; } set { _newPassword = value; } }
 
         internal override string GetPost(Account account)
         {
