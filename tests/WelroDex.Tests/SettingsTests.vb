@@ -294,6 +294,27 @@ Public Class SettingsTests
         Assert.False(a.Allowed(enumUserPerm.SEE_FINANCIALS))
     End Sub
 
+    ''' <summary>A user who is not a system engineer is refused the site dialog in add mode as in edit mode: told so, and the dialog closes.</summary>
+    <Fact>
+    Public Sub AddSiteDialogIsRefusedToAUserWhoIsNoEngineer()
+        _comodFiles.Access = LoggedIn(0, False)
+        Dim told = False
+        Using f As New frmAddSite(New List(Of String)), t As New Timer With {.Interval = 100}
+            ' Closes the message box the dialog shows, as its user would.
+            AddHandler t.Tick, Sub()
+                                   For Each box In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                       told = True
+                                       box.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            f.Show()
+            Application.DoEvents()
+            Assert.True(told)
+            Assert.False(f.Visible)
+        End Using
+    End Sub
+
     ''' <summary>The access module reports the API's refusal of a site the key does not reach, and hands back no access.</summary>
     <Fact>
     Public Sub AccessOfASiteOutsideTheCompanyIsRefused()

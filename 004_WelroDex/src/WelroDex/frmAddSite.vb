@@ -187,7 +187,6 @@ Partial Public Class frmAddSite
         If Not Me.EditMode Then
             Me.lblold.Visible = False
             Me.txtOldInsCode.Visible = False
-            Exit Sub
         Else
             Me.txtDisplayName.Enabled = False
             Me.cboServer.Enabled = False
@@ -199,7 +198,7 @@ Partial Public Class frmAddSite
             End If
         End If
 
-        ' Reached only in edit mode, since add mode exits above.
+        ' Reached in add mode and in edit mode alike.
         If Not _comodFiles.Access.IsSystemEngineer Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Only system engineers can create sites.", MsgBoxStyle.OkOnly, Nothing)
             Me.retCancelled = True
