@@ -184,11 +184,10 @@ Partial Public Class frmNewLookClockListForRoster
         Select Case AccessType
 
             Case AccessProtectedOptions.ADMIN_SECTION
-                ' Access is granted with either permission, or when the user lacks the deny flag
-                ' for modifying clock times.
+                ' Access is granted with either permission, or to an administrator.
                 If _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) OrElse
                    _comodFiles.Access.Allowed(enumUserPerm.SUBMIT_TIMESHEETS) OrElse
-                   Not _comodFiles.Access.Allowed(enumUserPerm.DENY_MODIFY_CLOCK_TIMES) Then
+                   _comodFiles.Access.IsAdmin() Then
 
                     Dim frmAdminScreen As New frmAdmin()
                     If Not frmAdminScreen.IsDisposed Then
