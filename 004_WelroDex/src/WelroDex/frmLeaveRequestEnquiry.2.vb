@@ -63,7 +63,7 @@ Partial Public Class frmLeaveRequestEnquiry
                     rangeTo = Format(grdRequests(grdRequests.Row, CStr(LookupTextById(67484))), LookupTextById(670762))
                     startDate = leaveStart.ToString("yyyy-MM-dd")
 
-                    emails = Get_SportalTable("WebUsersLeaveRequestsEmails".Replace("@LEAVEREASON", leaveReason).Replace("@STARTDATE", startDate).Replace(CStr(LookupTextById(698638)), fromDate).Replace(CStr(LookupTextById(698650)), toDate))
+                    emails = Get_SportalTable("WebUsersLeaveRequestsEmails".Replace("@LEAVEREASON", leaveReason.Replace("'", "''")).Replace("@STARTDATE", startDate).Replace(CStr(LookupTextById(698638)), fromDate).Replace(CStr(LookupTextById(698650)), toDate))
 
                     RemoveHandler grdEmails.AfterRowColChange, AddressOf OnEmailRowChanged
                     grdEmails.DataSource = emails
