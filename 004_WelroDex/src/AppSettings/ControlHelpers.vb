@@ -200,6 +200,8 @@ Module ControlHelpers
     Private _montserratBold As FontFamily
     Private _montserratRegular As FontFamily
     Private _montserratItalic As FontFamily
+    ' The collections the cached families come from, kept so that those families stay usable.
+    Private _montserratFonts As New List(Of Drawing.Text.PrivateFontCollection)
     Public CaptureInProgress As Boolean
     Private _overlayShown As Boolean
 
@@ -408,23 +410,23 @@ Module ControlHelpers
         Dim family As FontFamily
         Dim fontCount As UInteger
 
-        Using pfc As New Drawing.Text.PrivateFontCollection
-            ' AddMemoryFont needs the data in unmanaged memory, hence the copy.
-            Dim fontPtr As IntPtr = Marshal.AllocCoTaskMem(fontData.Length)
-            Dim byName As Boolean = False
-            Try
-                AddFontMemResourceEx(fontData, fontData.Length, IntPtr.Zero, fontCount)
-            Catch ex As EntryPointNotFoundException
-                ' No gdi32 under Mono, where a private collection's family has no metrics: the
-                ' family is taken by name (an installed Montserrat, else the default family).
-                byName = True
-            End Try
-            Marshal.Copy(fontData, 0, fontPtr, fontData.Length)
-            pfc.AddMemoryFont(fontPtr, fontData.Length)
-            Marshal.FreeCoTaskMem(fontPtr)
-            family = pfc.Families(0)
-            If byName Then family = New FontFamily(family.Name)
-        End Using
+        Dim pfc As New Drawing.Text.PrivateFontCollection
+        _montserratFonts.Add(pfc)
+        ' AddMemoryFont needs the data in unmanaged memory, hence the copy, which stays allocated
+        ' for as long as the collection and its family are in use.
+        Dim fontPtr As IntPtr = Marshal.AllocCoTaskMem(fontData.Length)
+        Dim byName As Boolean = False
+        Try
+            AddFontMemResourceEx(fontData, fontData.Length, IntPtr.Zero, fontCount)
+        Catch ex As EntryPointNotFoundException
+            ' No gdi32 under Mono, where a private collection's family has no metrics: the
+            ' family is taken by name (an installed Montserrat, else the default family).
+            byName = True
+        End Try
+        Marshal.Copy(fontData, 0, fontPtr, fontData.Length)
+        pfc.AddMemoryFont(fontPtr, fontData.Length)
+        family = pfc.Families(0)
+        If byName Then family = New FontFamily(family.Name)
 
         Return family
     End Function
