@@ -135,6 +135,8 @@ Partial Friend Class AvailabilityForm
         Dim iHigh As Integer
         Dim oAvail As clAvailability.clDay
 
+        SaveDayAvailability()
+
         iHigh = Me.tbcDays.TabCount - 1
         For iWeekdayNumber = 0 To iHigh
             oAvail = _availabilityDays(iWeekdayNumber)
@@ -148,8 +150,6 @@ Partial Friend Class AvailabilityForm
             End If
             oAvail = Nothing
         Next
-
-        SaveDayAvailability()
 
         'Update the new entry with the start and end dates
         With _availabilityDays

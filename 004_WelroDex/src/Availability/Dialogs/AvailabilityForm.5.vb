@@ -9,7 +9,7 @@ Partial Friend Class AvailabilityForm
     ''' <summary>
     ''' Rejects a reversed span, then saves the entry for the selected cycle and closes with OK.
     ''' </summary>
-    Private Sub PopulateFromEntry(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PopulateFromEntry(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' Days on hidden tabs are reset to an empty clDay so their stale values are not saved.
         ' Each tab's Tag holds its index into rawDays.
         For i = 0 To _tbDays.TabCount - 1
@@ -19,6 +19,8 @@ Partial Friend Class AvailabilityForm
                 End If
             End If
         Next
+
+        LoadAvailability(_tbDays.SelectedTab)
 
         ' Two-week cycles check all tabs; one-week cycles check only indexes 0 to 6.
         For dayIndex = 0 To If(rdFortnight.Checked, _tbDays.TabCount - 1, 6)
@@ -33,8 +35,6 @@ Partial Friend Class AvailabilityForm
                 End If
             End With
         Next
-
-        LoadAvailability(_tbDays.SelectedTab)
 
         'okay so now we're dealing with the availability entry
         With _currentEntry
