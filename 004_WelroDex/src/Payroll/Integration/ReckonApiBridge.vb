@@ -308,6 +308,7 @@ Partial Module ReckonApiBridge
         Dim tokenRefreshed As Boolean
         Dim body As String
         Dim request As String
+        Dim innerRequest As String
         Dim today As Date
         Dim currentYear As String
         Dim previousYear As String
@@ -344,6 +345,8 @@ Partial Module ReckonApiBridge
         request = request.Replace(StringTable.StringTable.GetMessageText(12150), "")
         request = request.Replace(StringTable.StringTable.GetMessageText(4824), "")
         request = request.Replace(StringTable.StringTable.GetMessageText(30332), "")
+        ' Kept unwrapped for the previous-year fallback, which wraps it afresh.
+        innerRequest = request
 
         request = StringTable.StringTable.GetMessageText(272978) & companyFileName.Replace(StringTable.StringTable.GetMessageText(17466), StringTable.StringTable.GetMessageText(34154)) & StringTable.StringTable.GetMessageText(273012) & request.Trim() & StringTable.StringTable.GetMessageText(273050) & currentYear & trailer & StringTable.StringTable.GetMessageText(273098) & payrollUserId & StringTable.StringTable.GetMessageText(273134) & payrollPassword & StringTable.StringTable.GetMessageText(273170)
 
@@ -354,7 +357,7 @@ Partial Module ReckonApiBridge
         ' On this error text the request is rebuilt with previousYear and posted once more. That
         ' second result is returned as it is, with no further fallback.
         If errorMessage.Contains(StringTable.StringTable.GetMessageText(273986)) Then
-            request = StringTable.StringTable.GetMessageText(272978) & companyFileName.Replace(StringTable.StringTable.GetMessageText(17466), StringTable.StringTable.GetMessageText(34154)) & StringTable.StringTable.GetMessageText(273012) & request.Trim().Replace(StringTable.StringTable.GetMessageText(17466), StringTable.StringTable.GetMessageText(34154)) & StringTable.StringTable.GetMessageText(273050) & previousYear & trailer & StringTable.StringTable.GetMessageText(273098) & payrollUserId & StringTable.StringTable.GetMessageText(273134) & payrollPassword & StringTable.StringTable.GetMessageText(273170)
+            request = StringTable.StringTable.GetMessageText(272978) & companyFileName.Replace(StringTable.StringTable.GetMessageText(17466), StringTable.StringTable.GetMessageText(34154)) & StringTable.StringTable.GetMessageText(273012) & innerRequest.Trim().Replace(StringTable.StringTable.GetMessageText(17466), StringTable.StringTable.GetMessageText(34154)) & StringTable.StringTable.GetMessageText(273050) & previousYear & trailer & StringTable.StringTable.GetMessageText(273098) & payrollUserId & StringTable.StringTable.GetMessageText(273134) & payrollPassword & StringTable.StringTable.GetMessageText(273170)
             Return PostAndReadResponse(request, body, responseText, errorMessage, mode, empInfo)
         End If
 
