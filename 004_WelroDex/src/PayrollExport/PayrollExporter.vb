@@ -941,7 +941,7 @@ Module PayrollExporter
     End If
 
     frmExport.ShowDialog(objForm)
-    bExported = frmExport.ExportHadErrors
+    bExported = frmExport.ExportSucceeded
     If bExported Then
       SaveTimesheetAndStaff(objForm, objGarviDexSettings, dFortnightStart, objSubmitted, objTS, objPrevTS, bResubmit, True, True, True)
     End If

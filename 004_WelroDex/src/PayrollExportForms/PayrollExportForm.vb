@@ -15,7 +15,7 @@ Friend Class PayrollExportForm
     ''' Assigned from the export result flag once PerformExport returns. It stays False if the user
     ''' cancels the credential prompt, because the form closes before the export runs.
     ''' </summary>
-    Public ExportHadErrors As Boolean = False
+    Public ExportSucceeded As Boolean = False
     Dim periodEnding As Date
     Dim submittedTimesheet As clSubmitted
     Dim currentTimesheet As Timesheet
@@ -228,7 +228,7 @@ Friend Class PayrollExportForm
             printOptions.ShowDialog(Me)
         End If
 
-        ExportHadErrors = exportResult
+        ExportSucceeded = exportResult
 
         ' A False result closes the form with no per-format message and no email.
         If Not exportResult Then
