@@ -377,6 +377,8 @@ Module RosterUploader
 
                 Next
 
+            Else
+                Return False
             End If
 
             If changed Then
