@@ -61,8 +61,11 @@ Partial Friend Class StaffListForm
 
         ' Append is False, so an existing file is replaced. ASCII encoding writes characters
         ' outside ASCII as '?'.
-        My.Computer.FileSystem.WriteAllText(FolderBrowserDialog1.SelectedPath & "DeletedStaffCodes.txt", sNames, False, System.Text.Encoding.ASCII)
-        MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Error WjJdPp3 - Could not log deleted staff code to file " & FolderBrowserDialog1.SelectedPath & "DeletedStaffCodes.txt", MsgBoxStyle.OkOnly, Nothing)
+        Try
+            My.Computer.FileSystem.WriteAllText(System.IO.Path.Combine(FolderBrowserDialog1.SelectedPath, "DeletedStaffCodes.txt"), sNames, False, System.Text.Encoding.ASCII)
+        Catch ex As Exception
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Error WjJdPp3 - Could not log deleted staff code to file " & System.IO.Path.Combine(FolderBrowserDialog1.SelectedPath, "DeletedStaffCodes.txt"), MsgBoxStyle.OkOnly, Nothing)
+        End Try
     End Sub
 
     Private Sub CloseThisForm(ByVal sender As System.Object, ByVal e As System.EventArgs)
