@@ -820,4 +820,64 @@ Public Class PayrollExportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' HR3: reading a pay run (GetPayRun, after its sign-in) asks the service for the pay runs and
+    ''' hands back what it sends, and posts nothing, so no pay run is made. The service is a
+    ''' stand-in on 127.0.0.1 that the requests reach as their proxy.
+    ''' </summary>
+    <Fact>
+    Public Sub Hr3PayRunIsReadWithoutPostingOne()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim seen As New List(Of String)
+        Dim server As New Threading.Thread(
+            Sub()
+                Try
+                    Do
+                        Using client = listener.AcceptTcpClient, stream = client.GetStream
+                            Dim reader As New StreamReader(stream, Text.Encoding.ASCII)
+                            Dim request = reader.ReadLine, line = "", length = 0, hash = False
+                            Do
+                                line = reader.ReadLine
+                                If line.StartsWith("Content-Length:", StringComparison.OrdinalIgnoreCase) Then length = CInt(line.Substring(15).Trim)
+                                If line.StartsWith("X-HASH:", StringComparison.OrdinalIgnoreCase) Then hash = True
+                                If line.StartsWith("Expect:", StringComparison.OrdinalIgnoreCase) Then stream.Write(Text.Encoding.ASCII.GetBytes("HTTP/1.1 100 Continue" & vbCrLf & vbCrLf), 0, 25)
+                            Loop Until line = ""
+                            If length > 0 Then reader.ReadBlock(New Char(length - 1) {}, 0, length)
+                            SyncLock seen
+                                seen.Add(request)
+                            End SyncLock
+                            Dim body = If(request.Contains("/login "), If(hash, "token1", "nonce1"), If(request.StartsWith("GET") AndAlso request.Contains("/payruns "), "[{""Description"":""Roster_Harbour Cafe_20250303""}]", "{}"))
+                            Dim reply = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: application/json" & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & body)
+                            stream.Write(reply, 0, reply.Length)
+                        End Using
+                    Loop
+                Catch ex As Net.Sockets.SocketException
+                Catch ex As ObjectDisposedException
+                End Try
+            End Sub) With {.IsBackground = True}
+        server.Start()
+        Dim proxy = Net.WebRequest.DefaultWebProxy
+        Dim access = _comodFiles.Access
+        Try
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(listener.LocalEndpoint, Net.IPEndPoint).Port)
+            _comodFiles.Access = New clAccess
+            _comodFiles.LocOpts = New clLocOpts
+            Dim args As Object() = {New clGlobalSettings.MyobSettings, False, "http://harbourcafe", "", ""}
+
+            Assert.True(CBool(Run("WelroDex.HR3._comodHR3", "GetPayRun", args)), CStr(args(4)))
+
+            Assert.Equal("[{""Description"":""Roster_Harbour Cafe_20250303""}]", CStr(args(3)))
+            SyncLock seen
+                Assert.DoesNotContain(seen, Function(l) l.StartsWith("POST"))
+                Assert.StartsWith("GET http://harbourcafe.", seen.Last)
+                Assert.Contains("/api/v1/payruns ", seen.Last)
+            End SyncLock
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+            _comodFiles.Access = access
+            listener.Stop()
+        End Try
+    End Sub
+
 End Class

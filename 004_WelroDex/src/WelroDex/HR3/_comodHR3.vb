@@ -398,15 +398,17 @@ Module _comodHR3
         Return True
     End Function
 
-    Public Function GetPayRun(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByVal PayRunData As String, ByRef outError As String) As Boolean
+    Public Function GetPayRun(ByVal Mappings As clGlobalSettings.MyobSettings, ByVal UseIP As Boolean, ByVal IPAddress As String, ByRef PayRunData As String, ByRef outError As String) As Boolean
 
         Dim outInfo As String = ""
 
-        ' A failed request returns False, with the message in outError.
-        If Not CreateWebRequest(Mappings, UseIP, IPAddress, "payruns", "POST", outInfo, True, PayRunData, outError) Then
+        ' A failed request returns False, with the message in outError. On success PayRunData
+        ' receives the pay run JSON as the service sends it.
+        If Not CreateWebRequest(Mappings, UseIP, IPAddress, "payruns", "GET", outInfo, False, Nothing, outError) Then
             Return False
         End If
 
+        PayRunData = outInfo
         Return True
 
     End Function
