@@ -132,4 +132,33 @@ Public Class SalesMessagesTests
                 End Sub)
     End Sub
 
+    ''' <summary>When listing or reading published rosters fails, the e-mail to support still names the location but carries none of its keys.</summary>
+    <Fact>
+    Public Sub PublishedRosterFailureEmailLeavesOutTheLocationKeys()
+        WithApi(Sub(api)
+                    Dim name = Guid.NewGuid.ToString("N"), secret = Guid.NewGuid.ToString("N")
+                    _comodMain.BridaToAPIv2_0 = api
+                    Cloud.Session.modSession.Username = Site
+                    _comodFiles.Access = New clAccess
+                    _comodFiles.GarviDex = New clGarviDexSettings
+                    _comodFiles.AppCredentials = New clLocation With {.Username = name, .InstallCode = secret, .APIKey = secret, .APISecret = secret}
+                    Const R = "WelroDex.RosterUtilsv2_0.modAPIRosterv2_0"
+                    Assert.False(CBool(Run(R, "ListPublished", Nothing, "nosuchsite", Nothing, False)))
+                    Assert.False(CBool(Run(R, "ReadPublishedCopy", Nothing, "nosuchsite", Today, Today.AddDays(6), Nothing, False, True)))
+                    ' The stand-in keeps each e-mail as a file of its data folder (api-* under the temp folder).
+                    Dim sent = ""
+                    For Each d In IO.Directory.GetDirectories(IO.Path.GetTempPath, "api-*")
+                        Try
+                            For Each f In IO.Directory.GetFiles(IO.Path.Combine(d, Site, "Email"), "*.json")
+                                Dim mail = IO.File.ReadAllText(f)
+                                If mail.Contains(name) Then sent &= mail
+                            Next
+                        Catch ex As IO.IOException ' another run's folder, without e-mails or being removed
+                        End Try
+                    Next
+                    Assert.Equal(2, (sent.Length - sent.Replace(name, "").Length) \ name.Length)
+                    Assert.DoesNotContain(secret, sent)
+                End Sub)
+    End Sub
+
 End Class

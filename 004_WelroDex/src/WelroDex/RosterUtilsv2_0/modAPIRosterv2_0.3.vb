@@ -45,7 +45,8 @@ Partial Public Module modAPIRosterv2_0
                 End Try
 
                 Try
-                    sELData = JSON_Serialise(AppCredentials)
+                    ' The location's install code, API key and secret and sign-in tokens stay out of the e-mail.
+                    sELData = JSON_Serialise(New With {AppCredentials.Server, AppCredentials.Username, AppCredentials.LocationName, AppCredentials.APILocId, AppCredentials.LastDiskSpaceNotification, AppCredentials.UserType})
                 Catch ex As Exception
                     sELData = ex.ToString()
                 End Try
@@ -273,7 +274,8 @@ Partial Public Module modAPIRosterv2_0
                 End Try
 
                 Try
-                    sLocalData = JSON_Serialise(AppCredentials)
+                    ' The location's install code, API key and secret and sign-in tokens stay out of the e-mail.
+                    sLocalData = JSON_Serialise(New With {AppCredentials.Server, AppCredentials.Username, AppCredentials.LocationName, AppCredentials.APILocId, AppCredentials.LastDiskSpaceNotification, AppCredentials.UserType})
                 Catch ex As Exception
                     sLocalData = ex.ToString()
                 End Try
