@@ -110,6 +110,30 @@ Public Class RosterTests
         End Using
     End Sub
 
+    ''' <summary>A new template named too long for a file name is refused with a message, and the wizard stays on its first step.</summary>
+    <Fact>
+    Public Sub CreateRosterWizardRefusesATemplateNameTooLongForAFile()
+        Settings()
+        Cloud.Session.modSession.Username = "harbourcafe"
+        Using f As Form = CType(Make("RosterDialogs.CreateRosterForm", New List(Of String), New List(Of String), True), Form)
+            CType(Member(f, "txtTemplate"), TextBox).Text = New String("w"c, 300)
+            ' The message box is modal: a timer reads it and closes it.
+            Dim shown As New List(Of String)
+            Using closer As New Timer With {.Interval = 100}
+                AddHandler closer.Tick, Sub()
+                                            For Each box In Application.OpenForms.Cast(Of Form).Where(Function(o) o IsNot f AndAlso o.Modal).ToList
+                                                shown.Add(box.Text)
+                                                box.Close()
+                                            Next
+                                        End Sub
+                closer.Start()
+                Member(f, "btnNext_Click")
+            End Using
+            Assert.Single(shown)
+            Assert.False(CType(Member(f, "btnCreate"), Button).Enabled)
+        End Using
+    End Sub
+
     ''' <summary>A template saved to the vendor API (the stand-in) is read back by name with its shifts.</summary>
     <Fact>
     Public Sub TemplateIsSavedAndReadBackByNameFromTheApi()

@@ -175,8 +175,9 @@ Friend Class RosterCopyForm
             'Make sure the name can be used as a file name
             Try
                 ' Writing and then deleting an empty file checks that the typed name works as a
-                ' file name. Only ArgumentException and DirectoryNotFoundException are turned into
-                ' a message; any other exception leaves this handler.
+                ' file name. Only the exceptions a bad name gives (ArgumentException,
+                ' DirectoryNotFoundException, NotSupportedException, PathTooLongException) are
+                ' turned into a message; any other exception leaves this handler.
                 If Not My.Computer.FileSystem.DirectoryExists(Paths.Roster(modSession.Host, modSession.Username)) Then
                     My.Computer.FileSystem.CreateDirectory(Paths.Roster(modSession.Host, modSession.Username))
                 End If
@@ -187,6 +188,9 @@ Friend Class RosterCopyForm
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(764640), MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             Catch ex As IO.DirectoryNotFoundException
+                MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(764640), MsgBoxStyle.OkOnly, Nothing)
+                Exit Sub
+            Catch ex As Exception When TypeOf ex Is NotSupportedException OrElse TypeOf ex Is IO.PathTooLongException
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(764640), MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             End Try

@@ -210,8 +210,9 @@ Partial Friend Class CreateRosterForm
                     End If
 
                     ' Writing and deleting an empty file tests that the name is a legal file name.
-                    ' Only ArgumentException and DirectoryNotFoundException are caught; any other
-                    ' error propagates.
+                    ' Only the exceptions a bad name gives (ArgumentException,
+                    ' DirectoryNotFoundException, NotSupportedException, PathTooLongException) are
+                    ' caught; any other error propagates.
                     My.Computer.FileSystem.WriteAllText(Paths.Roster(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) & "\" & txtTemplate.Text & ".xml", "", False)
                     My.Computer.FileSystem.DeleteFile(Paths.Roster(Cloud.Session.modSession.Host, Cloud.Session.modSession.Username) & "\" & txtTemplate.Text & ".xml", UIOption.OnlyErrorDialogs, RecycleOption.DeletePermanently)
 
@@ -219,6 +220,9 @@ Partial Friend Class CreateRosterForm
                     MessageBoxCompat.ShowMessage(Me, "There was a problem creating your template. Please ensure you name your file correctly (please avoid special characters in your file name). If you continue to experience difficulties, please call us on (03) 9552-6064", MsgBoxStyle.OkOnly, Nothing)
                     Exit Sub
                 Catch ex As DirectoryNotFoundException
+                    MessageBoxCompat.ShowMessage(Me, "There was a problem creating your template. Please ensure you name your file correctly (please avoid special characters in your file name). If you continue to experience difficulties, please call us on (03) 9552-6064", MsgBoxStyle.OkOnly, Nothing)
+                    Exit Sub
+                Catch ex As Exception When TypeOf ex Is NotSupportedException OrElse TypeOf ex Is PathTooLongException
                     MessageBoxCompat.ShowMessage(Me, "There was a problem creating your template. Please ensure you name your file correctly (please avoid special characters in your file name). If you continue to experience difficulties, please call us on (03) 9552-6064", MsgBoxStyle.OkOnly, Nothing)
                     Exit Sub
                 End Try
