@@ -236,6 +236,68 @@ Public Class PrintPublishTests
         Assert.Equal(30.0F, rows("2").GetSplitColumnMinutesAndAdjustments(ts))
     End Sub
 
+    ''' <summary>The budget grid's wages row (FillRosterGrid, as the roster's budget view fills it) leaves out, for a user without admin financials, only the member whose own staff entry is hidden from such users.</summary>
+    <Fact>
+    Public Sub BudgetGridWagesLeaveOutOnlyTheMemberHiddenFromNonAdmins()
+        Settings()
+        Dim u As New clAccess.User("ann@harbour.test", "pw")
+        u(enumUserPerm.SEE_FINANCIALS) = True
+        _comodFiles.Access = New clAccess
+        _comodFiles.Access.Users.Add(u)
+        _comodFiles.Access.ForceLoggedInUserIndex(0)
+        ' Members 1 ($100) and 2 ($50, hidden from non-admin users) both work Monday.
+        Dim ts As New Core.Timesheet(Monday, Monday.AddDays(6))
+        ts.PayGroups.Columns.Add(New Core.PayGroup.Column With {.Name = "Ord", .Mult = 1, .InBudget = True})
+        For Each m In {(1L, False, 100L), (2L, True, 50L)}
+            Dim item As New Core.StaffListItem With {.HideFromNonAdminUsers = m.Item2}
+            GetType(Core.APICustomMongoListMember(Of Long)).GetField("_id", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(item, m.Item1)
+            ts.Staff.Add(item)
+            _comodFiles.StaffAPI.Items.Add(item)
+            Dim sp As New Core.Timesheet.Split With {.StartTime = Monday.AddHours(8), .EndTime = Monday.AddHours(16)}
+            sp.TSColumns(0).BeforeBonusCentsTimes1000 = m.Item3 * 100000
+            Dim sh As New Core.Timesheet.Shift With {.StaffCode = CStr(m.Item1)}
+            sh.Splits.Add(sp)
+            ts.Days(Monday).Shifts.Add(sh)
+        Next
+        Dim submitted = TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(Monday, ts)
+        Using owner As New Form, grid As New DataGridView
+            For c = 0 To 7
+                grid.Columns.Add("c" & c, "")
+            Next
+            Dim budget(6, 0) As Single
+            ' Rows in the order they are added: sales, actual sales, budget, wages (3), two headings, rostered and actual hours, variance, two rates.
+            ' A week with no sales entered.
+            Dim roster = WednesdayRoster()
+            For d = 0 To 13
+                roster.Days(d).rawProjSales = New List(Of clRoster.clSales)
+                roster.Days(d).rawOverrideActSales = New List(Of clRoster.clSales)
+            Next
+            Run("RosterPrinting2.RosterPrintHelper", "FillRosterGrid", owner, roster, _comodFiles.Groups.GetPayGroupAt(Monday), budget, New Single() {0}, 0, grid, 11, 1, 2, 3, 4, 5, 7, 6, 8, 9, 10, False, submitted, False, True)
+            Assert.Equal("100.00", grid.Rows(3).Cells(0).Value)
+        End Using
+    End Sub
+
+    ''' <summary>The pays view's printed summary (PrintRoster) of a template heads its day columns by weekday, as the template has no dates.</summary>
+    <Fact>
+    Public Sub PrintedSummaryOfATemplateHeadsItsDaysByWeekday()
+        Dim staff = Settings()
+        Dim rosterType = GetType(clStaff).Assembly.GetType("App.RosterHelpers").GetField("RosterType")
+        rosterType.SetValue(Nothing, modEnums.enumRosterType.TEMPLATE)
+        Try
+            WithApi(Sub(api)
+                        ' The print reads the week's clock times from the vendor API.
+                        _comodMain.BridaToAPIv2_0 = api
+                        _comodFiles.Access = New clAccess
+                        Using lv As New ListView With {.Width = 1000}
+                            Run("RosterPrinting2.RosterPrintHelper", "PrintRoster", Cafe, staff, lv, New List(Of String), Monday, False, WednesdayRoster(), TimesheetUtilsv2_0.modAPITimesheetv2_0.ConvertToclSubmittedForPrinting(Monday, New Core.Timesheet(Monday, Monday.AddDays(6))), False)
+                            Assert.Equal(_comodMain.GetWeekdayNameFromIndex(0, _comodFiles.GarviDex.StartingWeekDayIndex, True), lv.Columns(1).Text)
+                        End Using
+                    End Sub)
+        Finally
+            rosterType.SetValue(Nothing, modEnums.enumRosterType.NORMAL_ROSTER)
+        End Try
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>The payroll window's reports (pay-rate differences, payroll reports) go to the print options form: its print document draws the report's rows.</summary>

@@ -209,9 +209,9 @@ Namespace RosterPrinting2
                         For itemIndex = 0 To _comodFiles.StaffAPI.Items.Count - 1
                             staffItem = _comodFiles.StaffAPI.Items(itemIndex)
                             ' Users with admin financials see every staff member's wages.
-                            If Not IsPermissionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
+                            If staffItem.Code = staffEntry.Code AndAlso Not IsPermissionAllowed(_comodFiles.Access, enumUserPerm.SEE_ADMIN_FINANCIALS) Then
                                 ' When the central override is set, it decides. Otherwise the
-                                ' staff list item's HideFromNonAdminUsers flag decides.
+                                ' member's own staff list item's HideFromNonAdminUsers flag decides.
                                 If staffEntry.CentralOverrideHideFromNonAdminUsersSet AndAlso staffEntry.CentralOverrideHideFromNonAdminUsersValue Then
                                     hideStaff = True
                                 ElseIf Not staffEntry.CentralOverrideHideFromNonAdminUsersSet AndAlso staffItem.HideFromNonAdminUsers Then

@@ -72,7 +72,7 @@ Partial Module RosterPrintHelper
 
         Dim HoursRoster As New clHoursRoster()
 
-        Dim RosterType As enumRosterType
+        Dim RosterType As enumRosterType = App.RosterHelpers.RosterType
         Dim oPayGroup As clGroups.clPayGroup = If(CurrentSubmitted.PayGroups.Groups.Count > 0, If(RosterType = enumRosterType.NORMAL_ROSTER, CurrentSubmitted.PayGroups, Groups.Current), If(RosterType = enumRosterType.NORMAL_ROSTER, Groups.GetPayGroupAt(dtStartDate), Groups.Current))
 
         Dim CurrentPays As New clPays()
