@@ -187,10 +187,7 @@ Friend Class RosterCopyForm
             Catch ex As ArgumentException
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(764640), MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
-            Catch ex As IO.DirectoryNotFoundException
-                MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(764640), MsgBoxStyle.OkOnly, Nothing)
-                Exit Sub
-            Catch ex As Exception When TypeOf ex Is NotSupportedException OrElse TypeOf ex Is IO.PathTooLongException
+            Catch ex As Exception When TypeOf ex Is IO.DirectoryNotFoundException OrElse TypeOf ex Is NotSupportedException OrElse TypeOf ex Is IO.PathTooLongException
                 MessageDialogs.MessageBoxCompat.ShowMessage(Me, StringTable.StringTable.GetMessageText(764640), MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             End Try

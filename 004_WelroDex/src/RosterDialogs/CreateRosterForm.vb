@@ -219,10 +219,7 @@ Partial Friend Class CreateRosterForm
                 Catch ex As ArgumentException
                     MessageBoxCompat.ShowMessage(Me, "There was a problem creating your template. Please ensure you name your file correctly (please avoid special characters in your file name). If you continue to experience difficulties, please call us on (03) 9552-6064", MsgBoxStyle.OkOnly, Nothing)
                     Exit Sub
-                Catch ex As DirectoryNotFoundException
-                    MessageBoxCompat.ShowMessage(Me, "There was a problem creating your template. Please ensure you name your file correctly (please avoid special characters in your file name). If you continue to experience difficulties, please call us on (03) 9552-6064", MsgBoxStyle.OkOnly, Nothing)
-                    Exit Sub
-                Catch ex As Exception When TypeOf ex Is NotSupportedException OrElse TypeOf ex Is PathTooLongException
+                Catch ex As Exception When TypeOf ex Is DirectoryNotFoundException OrElse TypeOf ex Is NotSupportedException OrElse TypeOf ex Is PathTooLongException
                     MessageBoxCompat.ShowMessage(Me, "There was a problem creating your template. Please ensure you name your file correctly (please avoid special characters in your file name). If you continue to experience difficulties, please call us on (03) 9552-6064", MsgBoxStyle.OkOnly, Nothing)
                     Exit Sub
                 End Try
