@@ -61,10 +61,11 @@ Partial Friend Class StaffListForm
 
         ' Append is False, so an existing file is replaced. ASCII encoding writes characters
         ' outside ASCII as '?'.
+        Dim logFile As String = System.IO.Path.Combine(FolderBrowserDialog1.SelectedPath, "DeletedStaffCodes.txt")
         Try
-            My.Computer.FileSystem.WriteAllText(System.IO.Path.Combine(FolderBrowserDialog1.SelectedPath, "DeletedStaffCodes.txt"), sNames, False, System.Text.Encoding.ASCII)
+            My.Computer.FileSystem.WriteAllText(logFile, sNames, False, System.Text.Encoding.ASCII)
         Catch ex As Exception
-            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Error WjJdPp3 - Could not log deleted staff code to file " & System.IO.Path.Combine(FolderBrowserDialog1.SelectedPath, "DeletedStaffCodes.txt"), MsgBoxStyle.OkOnly, Nothing)
+            MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Error WjJdPp3 - Could not log deleted staff code to file " & logFile, MsgBoxStyle.OkOnly, Nothing)
         End Try
     End Sub
 
