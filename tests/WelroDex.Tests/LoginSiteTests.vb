@@ -63,7 +63,7 @@ Public Class LoginSiteTests
                 us.SiteSettingsInitialised = True
                 Assert.True(api.UpdateUserSettings("setup", "harbourbar", us0, us, w, err), err)
                 ' GarviDex settings are the vendor's own; the stand-in holds them as a document of its data folder.
-                Dim data = IO.Directory.GetDirectories(IO.Path.GetTempPath, "api-*").Single(Function(d) IO.Directory.GetFiles(d, "*.json", IO.SearchOption.AllDirectories).Any(Function(f) IO.File.ReadAllText(f).Contains(office)))
+                Dim data = ApiData
                 IO.Directory.CreateDirectory(IO.Path.Combine(data, "harbourbar", "GarviDex"))
                 IO.File.WriteAllText(IO.Path.Combine(data, "harbourbar", "GarviDex", "_.json"), "{Sites:[{SiteName:""harbourbar""}]}")
 

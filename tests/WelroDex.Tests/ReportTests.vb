@@ -120,7 +120,7 @@ Public Class ReportTests
                     Dim err = "", id As Long
                     Dim office = "Office " & Guid.NewGuid.ToString("N")
                     Assert.True(api.CreateLocationOptions("harbourcafe", office, id, err), err)
-                    Dim data = IO.Directory.GetDirectories(IO.Path.GetTempPath, "api-*").Single(Function(d) IO.Directory.GetFiles(d, "*.json", IO.SearchOption.AllDirectories).Any(Function(f) IO.File.ReadAllText(f).Contains(office)))
+                    Dim data = ApiData
                     ' The cafe's timesheet list as the API holds it: the weeks of 3, 10 and 24 March 2025 submitted, 17 March not.
                     Dim list As New ObsaTo.Core.TimesheetList
                     Dim items = CType(GetType(ObsaTo.Core.TimesheetList).GetField("mItems", All).GetValue(list), IList)

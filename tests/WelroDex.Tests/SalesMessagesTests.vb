@@ -145,16 +145,11 @@ Public Class SalesMessagesTests
                     Const R = "WelroDex.RosterUtilsv2_0.modAPIRosterv2_0"
                     Assert.False(CBool(Run(R, "ListPublished", Nothing, "nosuchsite", Nothing, False)))
                     Assert.False(CBool(Run(R, "ReadPublishedCopy", Nothing, "nosuchsite", Today, Today.AddDays(6), Nothing, False, True)))
-                    ' The stand-in keeps each e-mail as a file of its data folder (api-* under the temp folder).
+                    ' The stand-in keeps each e-mail as a file of its data folder.
                     Dim sent = ""
-                    For Each d In IO.Directory.GetDirectories(IO.Path.GetTempPath, "api-*")
-                        Try
-                            For Each f In IO.Directory.GetFiles(IO.Path.Combine(d, Site, "Email"), "*.json")
-                                Dim mail = IO.File.ReadAllText(f)
-                                If mail.Contains(name) Then sent &= mail
-                            Next
-                        Catch ex As IO.IOException ' another run's folder, without e-mails or being removed
-                        End Try
+                    For Each f In IO.Directory.GetFiles(IO.Path.Combine(ApiData, Site, "Email"), "*.json")
+                        Dim mail = IO.File.ReadAllText(f)
+                        If mail.Contains(name) Then sent &= mail
                     Next
                     Assert.Equal(2, (sent.Length - sent.Replace(name, "").Length) \ name.Length)
                     Assert.DoesNotContain(secret, sent)

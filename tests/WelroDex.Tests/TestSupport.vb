@@ -25,6 +25,9 @@ Module TestSupport
         Throw New MissingMemberException(o.GetType.Name, name)
     End Function
 
+    ''' <summary>The data folder of the stand-in that WithApi is running.</summary>
+    Friend ApiData As String
+
     ''' <summary>Runs body against the vendor API stand-in (stubs/ApiServer) on a free port with empty data, signed in as the cafe's key.</summary>
     Friend Sub WithApi(body As Action(Of Core))
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -37,6 +40,7 @@ Module TestSupport
             If root Is Nothing Then Throw New Exception("stubs/ApiServer/start.sh not found above the test assembly")
         Loop
         Dim data = IO.Path.Combine(IO.Path.GetTempPath, "api-" & Guid.NewGuid.ToString("N"))
+        ApiData = data
         Dim psi As New Diagnostics.ProcessStartInfo("bash", IO.Path.Combine(root, "stubs/ApiServer/start.sh") & " " & port & " " & data) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using server = Diagnostics.Process.Start(psi)
             Try
