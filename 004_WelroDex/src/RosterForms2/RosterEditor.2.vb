@@ -54,12 +54,12 @@ Namespace RosterForms2
             SetControlSize(GetCommandsGroup(Me), New System.Drawing.Size(800, 72))
             SetControlVisible(GetCommandsGroup(Me), False)
             SetControlVisible(btnCopyFrom, False)
-            SetControlVisible(GetClearDayButton(Me), False)
+            SetControlVisible(GetNewClearDayButton(Me), False)
             lblDailyHours.Location = New System.Drawing.Point(794, 25)
             CType(GetDailyHoursLabel(Me), System.Windows.Forms.Control).Visible = False
             CType(GetDailyHoursHeadingLabel(Me), System.Windows.Forms.Control).Location = New System.Drawing.Point(358, 25)
             SetControlVisible(GetDailyHoursHeadingLabel(Me), False)
-            SetControlVisible(GetDailyNotesTextBox(Me), False)
+            SetControlVisible(GetDailyNotesBox(Me), False)
             lblDailyNotes.Visible = False
             SetControlDock(GetDayGroup(Me), System.Windows.Forms.DockStyle.None)
             SetControlVisible(grpDay, False)

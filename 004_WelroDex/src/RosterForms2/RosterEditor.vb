@@ -280,10 +280,6 @@ Partial Friend Class RosterEditor
         Return DirectCast(target, RosterEditor).updChildrenPerDay
     End Function
 
-    Friend Shared Function GetClearDayButton(ByVal target As Object) As Object
-        Return DirectCast(target, RosterEditor).nbtnClearDay
-    End Function
-
     Friend Shared Function GetCloseButton(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).nbClose
     End Function
@@ -330,10 +326,6 @@ Partial Friend Class RosterEditor
 
     Friend Shared Function GetDailyNotesLabel(ByVal target As Object) As Object
         Return DirectCast(target, RosterEditor).lblDailyNotes
-    End Function
-
-    Friend Shared Function GetDailyNotesTextBox(ByVal target As Object) As Object
-        Return DirectCast(target, RosterEditor).ntbDailyNotes
     End Function
 
     Friend Shared Function GetDayGroup(ByVal target As Object) As Object

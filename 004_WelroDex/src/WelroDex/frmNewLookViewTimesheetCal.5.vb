@@ -144,7 +144,7 @@ Partial Public Class frmNewLookViewTimesheetCal
             Next
 
             InvalidateControl2(GetStripsPanel(Me))
-            UpdateControl(pnlStrips)
+            UpdateSurface(pnlStrips)
         End If
 
         InvalidateSurface(Me)

@@ -403,10 +403,6 @@ Partial Public Class frmNewLookViewTimesheetCal
         DirectCast(target, Control).Update()
     End Sub
 
-    Friend Shared Sub UpdateControl(ByVal target As Object)
-        DirectCast(target, Control).Update()
-    End Sub
-
     Friend Shared Sub SaveFormLocation(ByVal form As Object)
         _comodSerialise.WriteLocOpts(DirectCast(form, Form))
     End Sub

@@ -35,7 +35,7 @@ Partial Public Class frmRGClockOnDeptandRole
         ' the day filter below.
         EndDate = DateAdd(DateInterval.Day, 1, EndDate)
 
-        get_site_ratecodes(SiteCode)
+        TryLoadAccount(SiteCode)
 
         ListOfShiftRosters = ThisInfo.Site_ListOfRosters(Me, StartDate, EndDate)
 
@@ -239,7 +239,7 @@ Partial Public Class frmRGClockOnDeptandRole
             ThisInfo = Global.CompilerShims.RosterHelpers.GetSiteFiles(Me, ThisSiteCode, OldSettings, OldAccess)
 
             ' Only sites whose rate codes load get entries.
-            If get_site_ratecodes(ThisSiteCode) Then
+            If TryLoadAccount(ThisSiteCode) Then
 
                 StaffleaveRoles = ThisInfo.Site_LeaveRoles(Me)
 

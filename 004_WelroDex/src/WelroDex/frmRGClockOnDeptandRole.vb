@@ -296,10 +296,6 @@ Partial Public Class frmRGClockOnDeptandRole
     End Sub
 
     ' The site's account is loaded before its files are read; False when it cannot be.
-    Friend Shared Function get_site_ratecodes(ByVal siteCode As Object) As Boolean
-        Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
-    End Function
-
     Friend Shared Function TryLoadAccount(ByVal siteCode As Object) As Boolean
         Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
     End Function
