@@ -196,8 +196,9 @@ Partial Public Class frmRGExceptions
         If chkIgnoreLeave.Checked Then
             LoadLeaveRolesForSites()
         End If
-        ' Dollar values need both the feature to be enabled and the checkbox to be ticked.
-        includeDollars = CanSeeFinancials() AndAlso chkIncludeDollars.Checked
+        ' Dollar values need one of the financial permissions (the same test enables the box) and
+        ' the checkbox to be ticked.
+        includeDollars = CompilerShims.RosterHelpers.CanSeeFinancials() AndAlso chkIncludeDollars.Checked
 
         For sitecount = 0 To SiteListSelection(False) - 1
             code = SiteListSelection.SelectedSitesList(True).Keys(sitecount)

@@ -129,11 +129,6 @@ Partial Public Class frmRGExceptions
         DirectCast(target, FlexGroupControl).FilterRow = value
     End Sub
 
-    ' Dollar figures need one of the financial permissions (the same test enables the box).
-    Friend Shared Function CanSeeFinancials() As Boolean
-        Return _comodFiles.Access.Allowed(enumUserPerm.SEE_FINANCIALS) OrElse _comodFiles.Access.Allowed(enumUserPerm.SEE_ADMIN_FINANCIALS)
-    End Function
-
     Friend Shared Function TryLoadAccount(ByVal siteCode As Object) As Boolean
         Return CompilerShims.RosterHelpers.TryLoadAccount(CStr(siteCode))
     End Function
