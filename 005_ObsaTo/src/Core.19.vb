@@ -71,14 +71,14 @@ Partial Public Class Core
 		Dim LastCharRead As Char?
 		Dim Schema As clsSBSchema = Nothing
 		' Schemas are built once per type and shared across threads, so lookup and insert
-		' happen under one lock. The key is the type's FullName, including its namespace.
+		' happen under one lock. The key is the type's AssemblyQualifiedName, as in APIClone.
 		SyncLock Schemas
-			If Not Schemas.TryGetValue(GetType(T).FullName, Schema) Then
+			If Not Schemas.TryGetValue(GetType(T).AssemblyQualifiedName, Schema) Then
 				'Need to create
 				Schema = New clsSBSchema
 				Schema.AddRoot(Of T)()
 				GetNodeSBSchema(GetType(T).Name, Schema, GetType(T))
-				Schemas.Add(GetType(T).FullName, Schema)
+				Schemas.Add(GetType(T).AssemblyQualifiedName, Schema)
 			End If
 		End SyncLock
 		

@@ -324,13 +324,13 @@ Partial Public Class Core
     ' Schemas must already be assigned, since SyncLock on Nothing throws. The lock covers
     ' check-and-add so each schema is built once per name.
     SyncLock Schemas
-      ' The cache is keyed by the type's FullName, including its namespace.
-      If Not Schemas.TryGetValue(GetType(T).FullName, ObjectSchema) Then
+      ' The cache is keyed by the type's AssemblyQualifiedName, as in APIClone.
+      If Not Schemas.TryGetValue(GetType(T).AssemblyQualifiedName, ObjectSchema) Then
         'We haven't generated this schema before - generate and save it now
         ObjectSchema = New clsSBSchema
         ObjectSchema.AddRoot(Of T)()
         GetNodeSBSchema(GetType(T).Name, ObjectSchema, GetType(T))
-        Schemas.Add(GetType(T).FullName, ObjectSchema)
+        Schemas.Add(GetType(T).AssemblyQualifiedName, ObjectSchema)
       End If
     End SyncLock
 
