@@ -191,10 +191,7 @@ Partial Public Class Core
 		n = n.Replace(vbTab, "\t")
 		For i As Integer = n.Count - 1 To 0 Step -1
 			If AscW(n(i)) > 255 Then 'extended characters are escaped as \uXXXX
-				Dim b() As Byte = {CByte(Convert.ToInt32(n(i)) And &HFF), CByte(Convert.ToInt32(n(i)) >> 8)}
-				Dim hex1 As String = b(1).ToString("X2")
-				Dim hex2 As String = b(0).ToString("X2")
-				n = n.Substring(0, i) & "\u" & hex1 & hex2 & n.Substring(i + 1)
+				n = n.Substring(0, i) & "\u" & AscW(n(i)).ToString("X4") & n.Substring(i + 1)
 			End If
 		Next
 		' Names are quoted only when they contain a dot or a space. All other names are

@@ -97,11 +97,7 @@ Partial Public Class Core
       For i As Integer = sTemp.Count - 1 To 0 Step -1
         ' Only code points above 255 are escaped; characters 128 to 255 are written as they are.
         If AscW(sTemp(i)) > 255 Then
-          Dim bs() As Byte = {CByte(Convert.ToInt32(sTemp(i)) And &HFF), CByte(Convert.ToInt32(sTemp(i)) >> 8)}
-          Dim s4 As String = bs(1).ToString("X2")
-          Dim s2 As String = bs(0).ToString("X2")
-
-          sTemp = sTemp.Substring(0, i) & "\u" & s4 & s2 & sTemp.Substring(i + 1)
+          sTemp = sTemp.Substring(0, i) & "\u" & AscW(sTemp(i)).ToString("X4") & sTemp.Substring(i + 1)
         End If
       Next
       Return """" & sTemp & """"

@@ -312,13 +312,7 @@ Public Module modJSONParser
         For i As Integer = retValue.Count - 1 To 0 Step -1
             If AscW(retValue(i)) > 255 Then
                 'Value is not ascii, convert to \u hex character
-                Dim chr As String = retValue(i)
-                Dim byteValue() As Byte = {CByte(Convert.ToInt32(retValue(i)) And &HFF), CByte(Convert.ToInt32(retValue(i)) >> 8)}
-
-                Dim hexStr1 As String = byteValue(1).ToString("X2")
-                Dim hexStr0 As String = byteValue(0).ToString("X2")
-
-                retValue = retValue.Substring(0, i) & "\u" & hexStr1 & hexStr0 & retValue.Substring(i + 1)
+                retValue = retValue.Substring(0, i) & "\u" & AscW(retValue(i)).ToString("X4") & retValue.Substring(i + 1)
             End If
         Next
 
@@ -353,13 +347,7 @@ Public Module modJSONParser
         For i As Integer = retValue.Count - 1 To 0 Step -1
             If AscW(retValue(i)) > 255 Then
                 'Value is not ascii, convert to \u hex character
-                Dim chr As String = retValue(i)
-                Dim byteValue() As Byte = {CByte(Convert.ToInt32(retValue(i)) And &HFF), CByte(Convert.ToInt32(retValue(i)) >> 8)}
-
-                Dim hexStr1 As String = byteValue(1).ToString("X2")
-                Dim hexStr0 As String = byteValue(0).ToString("X2")
-
-                retValue = retValue.Substring(0, i) & "\u" & hexStr1 & hexStr0 & retValue.Substring(i + 1)
+                retValue = retValue.Substring(0, i) & "\u" & AscW(retValue(i)).ToString("X4") & retValue.Substring(i + 1)
             End If
         Next
 
