@@ -318,8 +318,7 @@ Public Module modJSONParser
 
         ' Names go out bare, in shell style, unless they are empty or hold a dot, a space, a
         ' colon, a brace or a bracket: a.b is written "a.b" while ab stays ab.
-        If retValue.Length = 0 OrElse retValue.Contains(".") OrElse retValue.Contains(" ") OrElse retValue.Contains(":") OrElse
-           retValue.Contains("{") OrElse retValue.Contains("}") OrElse retValue.Contains("[") OrElse retValue.Contains("]") Then
+        If retValue.Length = 0 OrElse retValue.IndexOfAny(". :{}[]".ToCharArray) >= 0 Then
             retValue = """" & retValue & """"
         End If
 
