@@ -339,13 +339,11 @@ Partial Public Class Core
     Dim Tries As Integer
     ' The fetch runs before the Tries check, so it is tried up to four times with three 500 ms
     ' pauses, about 1.5 s of waiting in all.
-    Dim Fetched As Boolean = GetResponseFromFlare(Client, UseFlareSandbox, "Employees/" & outFlareEmployeeId & "/PayrollDetails", Resp, outError, "")
-    While Not Fetched AndAlso Tries < 3
+    Do Until GetResponseFromFlare(Client, UseFlareSandbox, "Employees/" & outFlareEmployeeId & "/PayrollDetails", Resp, outError, "")
+      If Tries >= 3 Then Return False
       Threading.Thread.Sleep(500)
       Tries += 1
-      Fetched = GetResponseFromFlare(Client, UseFlareSandbox, "Employees/" & outFlareEmployeeId & "/PayrollDetails", Resp, outError, "")
-    End While
-    If Not Fetched Then Return False
+    Loop
     pg = JSONDeserialise(Of EmployeePayrollDetails)(Resp)
 
     'Send EmploymentBasis to Flare to change "Details (CONTINUOUS)" to "Details (Completed)"
