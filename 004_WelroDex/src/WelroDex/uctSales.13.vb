@@ -266,7 +266,9 @@ Namespace WelroDex
             'Projected Sales Per Labour Hour
             Dim dprojSalesPerHour As New List(Of Single)
             dTotal = 0
-            For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
+            ' The last pass, at index 7 (14 for a fortnight), gives the total: week sales divided by
+            ' week hours, not a sum of the daily rates.
+            For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))
                 ' The division runs before the zero check. Single division by zero gives Infinity
                 ' or NaN without throwing, and the check then replaces the result with 0.
                 Dim dPerHour As Single = dprojSalesDaily(iDay) / drosterHoursDaily(iDay)
@@ -275,31 +277,19 @@ Namespace WelroDex
                 End If
                 dprojSalesPerHour.Add(dPerHour)
             Next
-            ' The total is week sales divided by week hours, not a sum of the daily rates. Zero
-            ' rostered hours gives 0, as with the daily values.
-            dTotal = dprojSalesDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) / drosterHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)))
-            If drosterHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) = 0 Then
-                dTotal = 0
-            End If
-            dprojSalesPerHour.Add(dTotal)
             _AddRow(True, DeptIndex * LINES_PER_DEPARTMENT + PROJ_SALES_PER_LABOUR_HOUR_LINE_OFFSET, StringTable.StringTable.GetMessageText(522492) & SALES_TXT & StringTable.StringTable.GetMessageText(522872), "", dForegroundColor, dBackgroundColor, dprojSalesPerHour, dForegroundColor, dBackgroundColor, False, False)
 
             'Actual Sales Per Labour Hour
             Dim dactualSalesPerHour As New List(Of Single)
             dTotal = 0
-            For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 13, 6))
+            ' As above, the last pass gives the week total.
+            For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))
                 Dim dPerHour As Single = dactualSalesDaily(iDay) / dactualHoursDaily(iDay)
                 If dactualHoursDaily(iDay) = 0 Then
                     dPerHour = 0
                 End If
                 dactualSalesPerHour.Add(dPerHour)
             Next
-            ' Zero actual hours in the week gives 0 here, as with the projected total.
-            dTotal = dactualSalesDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) / dactualHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7)))
-            If dactualHoursDaily(CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))) = 0 Then
-                dTotal = 0
-            End If
-            dactualSalesPerHour.Add(dTotal)
             _AddRow(True, DeptIndex * LINES_PER_DEPARTMENT + ACT_SALES_PER_LABOUR_HOUR_LINE_OFFSET, StringTable.StringTable.GetMessageText(522642) & SALES_TXT & StringTable.StringTable.GetMessageText(522872), "", dForegroundColor, dBackgroundColor, dactualSalesPerHour, dForegroundColor, dBackgroundColor, False, False)
 
             ' This is reached only if nothing above throws; an exception leaves mbNoUpdate set to
