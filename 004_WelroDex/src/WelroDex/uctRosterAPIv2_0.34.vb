@@ -93,14 +93,9 @@ Partial Class uctRosterAPIv2_0
         End Select
     End Sub
 
-    Private Shared moAlertButtonFont As Font
-
-    Private Sub SetAlertButtonFont(btn As Button, eStyle As FontStyle)
-        Dim oOldFont As Font = moAlertButtonFont
-        moAlertButtonFont = New Font("Arial", 8.75F, eStyle)
-        btn.Font = moAlertButtonFont
-        If oOldFont IsNot Nothing Then oOldFont.Dispose()
-    End Sub
+    ' The alert button's two fonts, made once rather than on every refresh.
+    Private Shared ReadOnly moAlertFontBold As New Font("Arial", 8.75F, FontStyle.Bold)
+    Private Shared ReadOnly moAlertFontRegular As New Font("Arial", 8.75F, FontStyle.Regular)
 
     Private Sub UpdateAlertButton()
 
@@ -117,12 +112,12 @@ Partial Class uctRosterAPIv2_0
             If .Alerts.Count > 0 Then
                 .btnAlerts.Text = "Alerts (" & CStr(.Alerts.Count) & ")"
                 .btnAlerts.TextAlign = ContentAlignment.BottomCenter
-                SetAlertButtonFont(.btnAlerts, FontStyle.Bold)
+                .btnAlerts.Font = moAlertFontBold
                 .btnAlerts.Image = GetExclamationIcon()
                 .btnAlerts.ImageAlign = ContentAlignment.TopCenter
             Else
                 .btnAlerts.Text = "Alerts"
-                SetAlertButtonFont(.btnAlerts, FontStyle.Regular)
+                .btnAlerts.Font = moAlertFontRegular
                 .btnAlerts.TextAlign = ContentAlignment.MiddleCenter
                 .btnAlerts.Image = Nothing
             End If
