@@ -291,9 +291,9 @@ Public Class clDB_MYOB
                     ' Item positions follow the SELECT column list, so reordering or adding
                     ' columns there shifts every argument here. A null rate makes CSng throw and
                     ' fails the whole read instead of skipping the row.
-                    outResult.Add(CStr(Items(0)), CStr(Items(1)), CStr(Items(2)), Items(3) = "Y",
-                                  CSng(Items(4)), CStr(Items(5)),
-                                  Items(6).Trim = "H", CSng(Items(7)),
+                    outResult.Add(CStr(Items(0)), CStr(Items(3)), CStr(Items(2)), Items(8).Trim <> "Y",
+                                  CSng(Items(4)), BaseHourlyName,
+                                  CSng(Items(4)) > 0, 0,
                                   Items(8).Trim = "S",
                                   BaseHourlyName, "", False)
                 End While
