@@ -415,11 +415,11 @@ Public Class clDB_MYOB_Advanced_API
                                 If Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups.Count > 0 Then
                                     For cnt3 = 0 To Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups.Count - 1
                                         ' Only default pay groups are considered. The group must
-                                        ' take effect on or after the period start and, where an
-                                        ' expiry is set, expire no later than the period end.
+                                        ' take effect no later than the period end and, where an
+                                        ' expiry is set, expire no earlier than the period start.
                                         If Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).DefaultPayGroup.value Then
-                                            If Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).EffectiveDate.value IsNot Nothing AndAlso IsDate(Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).EffectiveDate.value) AndAlso Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).EffectiveDate.value.Value.Date < CheckDate.Date Then Continue For
-                                            If Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).ExpiryDate.value IsNot Nothing AndAlso IsDate(Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).ExpiryDate.value) AndAlso Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).ExpiryDate.value.Value.Date > Me.PayrollPeriodEndDate.Date Then Continue For
+                                            If Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).EffectiveDate.value IsNot Nothing AndAlso IsDate(Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).EffectiveDate.value) AndAlso Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).EffectiveDate.value.Value.Date > Me.PayrollPeriodEndDate.Date Then Continue For
+                                            If Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).ExpiryDate.value IsNot Nothing AndAlso IsDate(Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).ExpiryDate.value) AndAlso Me.EmpDetails.EmployeePayDetails(cnt2).PayGroups(cnt3).ExpiryDate.value.Value.Date < CheckDate.Date Then Continue For
                                             ' The whole pay-details record is serialised and sent
                                             ' with the new rate, and the cached copy in EmpDetails
                                             ' changes too. At most one pay group per employee is
