@@ -269,7 +269,7 @@ Public Class clDB_Quickbooks
                   outResult.Add(If(item.ListID Is Nothing, "", item.ListID.GetValue),
                      If(item.LastName Is Nothing, "", item.LastName.GetValue),
                      If(item.FirstName Is Nothing, "", item.FirstName.GetValue),
-                     If(item.IsActive Is Nothing, False, item.IsActive.GetValue),
+                     If(item.IsActive Is Nothing, False, Not item.IsActive.GetValue),
                      0, "", True, 0,
                      If(item.EmployeePayrollInfo.PayPeriod Is Nothing, False, item.EmployeePayrollInfo.PayPeriod.GetValue() = Interop.QBFC10.ENPayPeriod.ppWeekly),
                      "",
@@ -302,13 +302,13 @@ Public Class clDB_Quickbooks
                   Dim nextID As String = If(item.ListID Is Nothing, "", item.ListID.GetValue)
                   Dim nextLast As String = If(item.LastName Is Nothing, "", item.LastName.GetValue)
                   Dim nextFirst As String = If(item.FirstName Is Nothing, "", item.FirstName.GetValue)
-                  Dim nextIsActive As Boolean = If(item.IsActive Is Nothing, False, item.IsActive.GetValue)
+                  Dim nextIsActive As Boolean = If(item.IsActive Is Nothing, True, item.IsActive.GetValue)
                   Dim nextIsWeekly As Boolean = If(item.EmployeePayrollInfo.PayPeriod Is Nothing, False, item.EmployeePayrollInfo.PayPeriod.GetValue() = Interop.QBFC10.ENPayPeriod.ppWeekly)
                   ' EditSequence is kept so Write_Staff_Record can send it back. QuickBooks
                   ' accepts an EmployeeMod only when it matches the record's current sequence.
                   Dim nextEditSeq As String = If(item.EditSequence Is Nothing, "", item.EditSequence.GetValue())
 
-                  outResult.Add(nextID, nextLast, nextFirst, nextIsActive, hourlyRate, payItm, True, 0, nextIsWeekly, "", nextEditSeq, False)
+                  outResult.Add(nextID, nextLast, nextFirst, Not nextIsActive, hourlyRate, payItm, True, 0, nextIsWeekly, "", nextEditSeq, False)
                Next
             Next
          Loop While False
