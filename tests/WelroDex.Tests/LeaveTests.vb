@@ -85,6 +85,16 @@ Public Class LeaveTests
         Next
     End Sub
 
+    ''' <summary>Imported leave rows for one day each add their split once, however many the day already has.</summary>
+    <Fact>
+    Public Sub ImportedLeaveAddsEachSplitOfADayOnce()
+        Dim import As New clImportLeave, leave As New Core.LeaveList
+        For Each h In {9, 11, 14}
+            import.AddLeaveEntry("7", Monday, Monday.AddHours(h), Monday.AddHours(h + 1), New Core.Time(6, 0), New Core.Time(22, 0), "Annual", "", leave)
+        Next
+        Assert.Equal({9, 11, 14}, leave.Items(0).Items(0).Splits.Select(Function(s) s.Span.StartTime.Hour))
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>Timesheet accruals: the top-up comes once, at the start, and a year's weeks only after a year of work.</summary>

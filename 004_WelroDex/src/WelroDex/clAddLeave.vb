@@ -131,10 +131,10 @@ Public Class clAddLeave
                                         'adjust the start time.
                                         leaveRequest.Items(d).Splits(f).Span.StartTime = New Time(leaveShiftEndTime.Hour, leaveShiftEndTime.Minute)
                                     End If
-                                    ' This append sits inside the loop over existing splits, so it
-                                    ' runs once for each existing split on that day.
-                                    siteLeaveList.Items(c).Items(e).Splits.Add(leaveRequest.Items(d).Splits(f))
                                 Next
+                                ' Added once, after it has been checked against every existing
+                                ' split on that day.
+                                siteLeaveList.Items(c).Items(e).Splits.Add(leaveRequest.Items(d).Splits(f))
                             Next
                             dateFound = True
                             Exit For
