@@ -95,6 +95,16 @@ Public Class LeaveTests
         Assert.Equal({9, 11, 14}, leave.Items(0).Items(0).Splits.Select(Function(s) s.Span.StartTime.Hour))
     End Sub
 
+    ''' <summary>An imported row that starts inside the day's earlier leave and runs past it is cut to start where that leave ends.</summary>
+    <Fact>
+    Public Sub ImportedLeaveOverlappingTheEndOfEarlierLeaveStartsWhereItEnds()
+        Dim import As New clImportLeave, leave As New Core.LeaveList
+        import.AddLeaveEntry("7", Monday, Monday.AddHours(9), Monday.AddHours(13), New Core.Time(6, 0), New Core.Time(22, 0), "Annual", "", leave)
+        import.AddLeaveEntry("7", Monday, Monday.AddHours(11), Monday.AddHours(17), New Core.Time(6, 0), New Core.Time(22, 0), "Annual", "", leave)
+        Dim split = leave.Items(0).Items(0).Splits(1)
+        Assert.Equal({13, 17}, {split.Span.StartTime.Hour, split.Span.EndTime.Hour})
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>Timesheet accruals: the top-up comes once, at the start, and a year's weeks only after a year of work.</summary>

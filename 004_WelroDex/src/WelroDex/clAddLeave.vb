@@ -127,7 +127,7 @@ Public Class clAddLeave
                                     If requestStartTime <= leaveShiftStartTime AndAlso leaveRequestedPeriod.OverlapMinutes(leaveShiftPeriod) > 0 Then
                                         'adjust the end time.
                                         leaveRequest.Items(d).Splits(f).Span.EndTime = New Time(leaveShiftStartTime.Hour, leaveShiftStartTime.Minute)
-                                    ElseIf requestEndTime <= leaveShiftEndTime AndAlso leaveRequestedPeriod.OverlapMinutes(leaveShiftPeriod) > 0 Then
+                                    ElseIf requestEndTime >= leaveShiftEndTime AndAlso leaveRequestedPeriod.OverlapMinutes(leaveShiftPeriod) > 0 Then
                                         'adjust the start time.
                                         leaveRequest.Items(d).Splits(f).Span.StartTime = New Time(leaveShiftEndTime.Hour, leaveShiftEndTime.Minute)
                                     End If
