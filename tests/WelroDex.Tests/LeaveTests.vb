@@ -105,6 +105,24 @@ Public Class LeaveTests
         Assert.Equal({13, 17}, {split.Span.StartTime.Hour, split.Span.EndTime.Hour})
     End Sub
 
+    ''' <summary>With no one staff member chosen, the department filter selects the staff of the ticked departments.</summary>
+    <Fact>
+    Public Sub DepartmentFilterSelectsTheStaffOfTheTickedDepartments()
+        _comodFiles.Depts = New clDepartments With {.Use = True}
+        Using frm As New frmCombinedLeaveUnavailability
+            Dim depts = CType(Member(frm, "_departmentStaff"), SortedList(Of String, List(Of String)))
+            depts.Add("Bar", New List(Of String) From {"7"})
+            depts.Add("Kitchen", New List(Of String) From {"8"})
+            Dim filter As New ucChkcombo
+            filter.Add("Bar", False)
+            filter.Add("Kitchen", False)
+            filter.SetItemChecked(0, True)
+            GetType(frmCombinedLeaveUnavailability).GetProperty("cmbDeptFilter", All).SetValue(frm, filter)
+            Member(frm, "MakeFilteredStaffList")
+            Assert.Equal({"7"}, CType(Member(frm, "SelectedStaff"), List(Of String)))
+        End Using
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>Timesheet accruals: the top-up comes once, at the start, and a year's weeks only after a year of work.</summary>

@@ -4,7 +4,7 @@ Partial Public Class frmCombinedLeaveUnavailability
     Implements Availability.Dialogs.AvailabilityForm.AvailabilityUpdater
 
     Private _leaveBookingEnabled As Boolean
-    Private _departmentStaff As SortedList(Of String, List(Of String))
+    Private _departmentStaff As New SortedList(Of String, List(Of String))
 
     Public Sub InitialiseForm()
         Dim siteStaff As ObsaTo.Core.StaffList

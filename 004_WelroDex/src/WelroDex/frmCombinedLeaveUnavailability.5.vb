@@ -25,11 +25,11 @@ Namespace WelroDex
                 ElseIf _comodFiles.Depts.Use Then
                     For Each DeptOrUser As Object In cmbDeptFilter.SelectedItems
                         If Not Global.AppSettings.ControlHelpers.CaptureInProgress Then
-                            If Not _staffByDepartment.ContainsKey(CStr(DeptOrUser)) Then Continue For
+                            If Not _departmentStaff.ContainsKey(CStr(DeptOrUser)) Then Continue For
                         ElseIf Not AllowedDepartments.Contains(CStr(DeptOrUser)) Then
                             Continue For
                         End If
-                        For Each fullName As String In _staffByDepartment(DeptOrUser.ToString)
+                        For Each fullName As String In _departmentStaff(DeptOrUser.ToString)
                             If Not SelectedStaff.Contains(fullName) Then
                                 SelectedStaff.Add(fullName)
                             End If

@@ -26,7 +26,7 @@ Partial Public Class ucChkcombo
     Private _allowResizing As Boolean
 #End If
     Private _comboHeight As Integer
-    Private _checkedItems As List(Of Object)
+    Private _checkedItems As New List(Of Object)
     Private _displayText As String
     Private _hasPendingChange As Boolean
     ' Repeats the _CollapsedHeight property of ucChkcombo.2.vb (line 67), the copy that is built.
