@@ -190,6 +190,21 @@ Public Class PrintPublishTests
         End Using
     End Sub
 
+    ''' <summary>A roster's shifts reach its printable form: the departments it uses (GetAllDeptsInRoster, as publishing and the e-mailed roster read them) and, for an old-format roster, its rows by member (GroupRowsByStaffV1_0).</summary>
+    <Fact>
+    Public Sub PrintableRosterHoldsTheShiftsInBothFormats()
+        Settings()
+        Dim r As New Core.Roster(Monday, Monday.AddDays(13))
+        r.Days(Monday.AddDays(1)).Shifts.Add(Shift("1", 1, 9, 17))
+        Assert.Equal({"Bar"}, modRosterPublishing.GetAllDeptsInRoster(r))
+        Dim v1 As New SolriNia.Core.Roster(Monday)
+        Dim sh As New SolriNia.Core.Shift With {.StaffCode = "1"}
+        sh.Splits.Add(New SolriNia.Core.Split With {.StartTime = Monday.AddDays(1).AddHours(9), .EndTime = Monday.AddDays(1).AddHours(17), .Department = "Bar"})
+        v1.Days(Monday.AddDays(1)).Shifts.Add(sh)
+        Dim rows = CType(Run("RosterComparisons.RosterComparison", "GroupRowsByStaffV1_0", v1), SortedList(Of String, List(Of clRoster.clRow)))
+        Assert.Equal("Bar", rows("1")(1).Splits(0).Department)
+    End Sub
+
     ''' <summary>A roster week printed one week before a 4-week rotation starts is headed as rotation week 4, counting back through the cycle.</summary>
     <Fact>
     Public Sub PrintedRosterBeforeTheRotationStartCountsBackThroughTheCycle()

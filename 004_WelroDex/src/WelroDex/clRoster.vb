@@ -530,12 +530,12 @@ Namespace WelroDex
     End Property
 
     <Serializable()> Public Class clDay
-        Public Rows As clRows
-        Public rawProjSales As List(Of clSales)
-        Public rawOverrideActSales As List(Of clSales)
+        Public Rows As New clRows
+        Public rawProjSales As New List(Of clSales)
+        Public rawOverrideActSales As New List(Of clSales)
         Public Notes As String
-        Public rawDeptNotes As List(Of clRoster.clDeptNotes)
-        Public rawChildCount As List(Of clChildCount)
+        Public rawDeptNotes As New List(Of clRoster.clDeptNotes)
+        Public rawChildCount As New List(Of clChildCount)
         Public Published As Boolean
         ''' <summary>The day's notes for one department ("" for the whole day's notes).</summary>
         Public ReadOnly Property Item(ByVal Department As String) As String
