@@ -190,6 +190,16 @@ Public Class PrintPublishTests
         End Using
     End Sub
 
+    ''' <summary>The roster converted for printing (as the budget view reads it, by department) keeps each department's maximum budget from the first day.</summary>
+    <Fact>
+    Public Sub PrintableRosterKeepsTheDepartmentBudgets()
+        Dim r As New Core.Roster(Monday, Monday.AddDays(13))
+        r.Days(Monday).DepartmentInfo("Bar") = New Core.Roster.DeptInfo With {.Budget = 400}
+        r.Days(Monday).DepartmentInfo("Kitchen") = New Core.Roster.DeptInfo With {.Budget = 250}
+        Dim printable = RosterUtilsv2_0.modAPIRosterv2_0.ConvertToclRosterForPrinting(Monday, r)
+        Assert.Equal({400.0F, 250.0F, 650.0F}, {printable("Bar"), printable("Kitchen"), printable("")})
+    End Sub
+
     ''' <summary>A roster's shifts reach its printable form: the departments it uses (GetAllDeptsInRoster, as publishing and the e-mailed roster read them) and, for an old-format roster, its rows by member (GroupRowsByStaffV1_0).</summary>
     <Fact>
     Public Sub PrintableRosterHoldsTheShiftsInBothFormats()

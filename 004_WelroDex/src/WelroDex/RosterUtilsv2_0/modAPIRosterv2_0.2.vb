@@ -90,6 +90,7 @@ Partial Public Module modAPIRosterv2_0
                     Dim max As New clRoster.clMaxBudget
                     max.Department = sDept
                     max.Budget = rDay.DepartmentInfo(sDept).Budget
+                    r.MaximumBudgetByDepartment.Add(max)
                 End If
                 iDepartment += 1
             End While
