@@ -44,6 +44,7 @@ Partial Public Module modAPIStaffv2_0
 
             If oRead Is Nothing Then
                 outError = CStr(CreateObjectFromId(16708)) & outError
+                Return True
             End If
 
             If oRead.IsSaved Then
@@ -287,6 +288,11 @@ Partial Public Module modAPIStaffv2_0
         End With
 
         oProc = DoProcess(Nothing, AddressOf SaveMobileStaffList, oProc, "", "", False, True, False)
+
+        If oProc Is Nothing Then
+            outError = gsDFTD
+            Return False
+        End If
 
         Dim OK As Boolean
         ' outError is set only on failure or when codes are returned. Otherwise it keeps its
