@@ -88,6 +88,26 @@ Public Class SalesMessagesTests
                 End Sub)
     End Sub
 
+    ''' <summary>Client ID typed for handl survives the settings being saved while Ralderex, with its fixed login, is picked, then handl again.</summary>
+    <Fact>
+    Public Sub OwnPosLoginSurvivesASaveWithAFixedLoginProvider()
+        Const U = "WelroDex.UserSettingsUtilsv2_0.modAPIUserSettingsv2_0"
+        Dim g As New clGlobalSettings
+        g.POSInterfaceSettings.PosInterfaceType = modEnums.enmSalesType.HANDL
+        g.POSInterfaceSettings.Credentials.Username = "client-1"
+        Dim saved As New Core.UserSettings
+        g.POSInterfaceSettings.PosInterfaceType = modEnums.enmSalesType.RALDEREX
+        Run(U, "ConvertFromclGlobalPOSSettings", saved, g)
+        Dim fixedLogin = saved.POS.Username
+        g.POSInterfaceSettings.PosInterfaceType = modEnums.enmSalesType.HANDL
+        Run(U, "ConvertFromclGlobalPOSSettings", saved, g)
+        Assert.Equal("client-1", saved.POS.Username)
+        g.POSInterfaceSettings.Credentials.Username = "client-2"
+        g.POSInterfaceSettings.PosInterfaceType = modEnums.enmSalesType.RALDEREX
+        Run(U, "ConvertFromclGlobalPOSSettings", saved, g)
+        Assert.Equal(fixedLogin, saved.POS.Username)
+    End Sub
+
     ''' <summary>Options read where none were saved yet convert back for saving, and e-mails sent survive the round trip.</summary>
     <Fact>
     Public Sub LocationOptionsConvertBothWaysFromEmptyAndWithSentEmails()

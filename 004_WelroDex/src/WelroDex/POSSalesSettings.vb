@@ -73,11 +73,9 @@ Public Class POSSalesSettings
     Public Property Credentials As POSSalesSettings.clPOSInterfaceCredentials
         Get
             If Not FixedCredentials Then Return _credentials
-            ' The fixed entry is written into _credentials and returned as the same object, so
-            ' edits to its properties change the fixed login, and it stays in _credentials after
-            ' PosInterfaceType moves to a provider without fixed logins, until a new value is set.
-            _credentials = _fixedCredentialsList(PosInterfaceType)
-            Return _credentials
+            ' The fixed entry is returned as the same object, so edits to its properties change the
+            ' fixed login. _credentials is left as it was for the providers without fixed logins.
+            Return _fixedCredentialsList(PosInterfaceType)
         End Get
         Set(value As POSSalesSettings.clPOSInterfaceCredentials)
             ' While the selected provider has fixed logins, assignments are ignored without error.
