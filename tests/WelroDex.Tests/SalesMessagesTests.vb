@@ -108,6 +108,39 @@ Public Class SalesMessagesTests
         Assert.Equal(fixedLogin, saved.POS.Username)
     End Sub
 
+    ''' <summary>The unavailability report, run again on the same site files for another period, gets that period's availability, not the first one's.</summary>
+    <Fact>
+    Public Sub SiteAvailabilityForASecondPeriodIsThatPeriods()
+        WithApi(Sub(api)
+                    Dim list As New Core.AvailabilityList
+                    Dim staff As New Core.AvailabilityListItem With {.StaffId = 7}
+                    For Each m In {1, 3}
+                        staff.Items.Add(New Core.AvailabilityItem With {.StartDate = New Date(2025, m, 1), .EndDate = New Date(2025, m, 28)})
+                    Next
+                    list.Items.Add(staff)
+                    IO.Directory.CreateDirectory(IO.Path.Combine(ApiData, Site, "Availability"))
+                    IO.File.WriteAllText(IO.Path.Combine(ApiData, Site, "Availability", "_.json"), Core.JSONSerialise(list))
+                    _comodMain.BridaToAPIv2_0 = api
+                    Cloud.Session.modSession.Username = Site
+                    _comodFiles.Access = New clAccess
+                    _comodFiles.AppCredentials = New clLocation With {.LocationName = "Back office"}
+                    _comodFiles.UserSettings = New Core.UserSettings
+                    Dim gd As New clGarviDexSettings
+                    gd.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = Site, .FullSiteName = "Harbour Cafe"})
+                    _comodFiles.GarviDex = gd
+                    Try
+                        Dim files As New clsSiteFiles(Site, gd, _comodFiles.Access)
+                        Assert.Equal(New Date(2025, 1, 1), files.Site_Avail_V1(New Date(2025, 1, 1), New Date(2025, 1, 31)).Single.StartDate)
+                        ' March is asked for ten minutes on, past the cache's five-minute window.
+                        Dim cache = Member(files, "AvailabilityCache")
+                        cache.GetType.GetField("mLastUpdated", All).SetValue(cache, Now.AddMinutes(-10))
+                        Assert.Equal(New Date(2025, 3, 1), files.Site_Avail_V1(New Date(2025, 3, 1), New Date(2025, 3, 31)).Single.StartDate)
+                    Finally
+                        _comodMain.BridaToAPIv2_0 = Nothing
+                    End Try
+                End Sub)
+    End Sub
+
     ''' <summary>Options read where none were saved yet convert back for saving, and e-mails sent survive the round trip.</summary>
     <Fact>
     Public Sub LocationOptionsConvertBothWaysFromEmptyAndWithSentEmails()

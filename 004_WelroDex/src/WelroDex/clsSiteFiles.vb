@@ -79,8 +79,9 @@ Partial Public Class clsSiteFiles
             result = CType(GetFunctionResult(AvailabilityCache), clAvailability)
             Return result
         End If
-        ' Loading happens only when nothing has been loaded yet. An existing AvailabilityV1 is
-        ' reused as is.
+        ' Cleared whenever the range changed or the result aged, so the check below always
+        ' reloads for this FromDate/EndDate pair.
+        AvailabilityV1 = Nothing
         If AvailabilityV1 Is Nothing Then
             _GetAvailability_V1_ForSite(FromDate, EndDate)
         End If
