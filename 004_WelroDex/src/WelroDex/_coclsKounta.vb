@@ -195,6 +195,7 @@ Public Class _coclsKounta
 
 nextlogin:
 
+        KountaToken = ""
         KountaAuthToken = ""
 
         If _comodFiles.Access.LoggedInAsSystemEngineer() Then
