@@ -64,7 +64,7 @@ Public Class _coclsKounta
                     ' Only the calendar date of created_at is compared, so the time of day is
                     ' ignored.
                     If NewDate.Date = StartDate.AddDays(idx).Date Then
-                        outSales(idx) = dd(i).total
+                        outSales(idx) += dd(i).total
                     End If
                 End If
             Next
