@@ -150,6 +150,23 @@ Public Class StaffTests
         End Using
     End Sub
 
+    ''' <summary>Bulk import's pay group dialog opened with the non-API staff list (FullStaffDetails) lists a member without a pay group, and OK sets the group chosen for the row on the member.</summary>
+    <Fact>
+    Public Sub BulkImportPayGroupChosenIsSetOnANonApiMember()
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = Cafe})
+        Dim ann As New frmBulkImport_API.FullStaffDetails(New clStaff.Entry With {.ExternalPayrollCode = "E100", .FirstName = "Ann", .Surname = "Lee"}, Nothing)
+        Dim staff As New SortedList(Of String, SortedList(Of String, frmBulkImport_API.FullStaffDetails)) From {{Cafe, New SortedList(Of String, frmBulkImport_API.FullStaffDetails) From {{"E100 Ann Lee", ann}}}}
+        Using f As New frmBulkImportPayGroupSelect(True, staff, New SortedList(Of String, clGroups), New SortedList(Of String, String) From {{Cafe, ""}}, New List(Of String))
+            Member(f, "frmChangeStaffPayGroup_Load")
+            Dim grid = CType(Member(f, "grdStaff"), C1.Win.C1FlexGrid.C1FlexGrid)
+            Assert.Equal(2, grid.Rows.Count)
+            grid.Rows(1).Item("PayGroup") = "Casual"
+            Member(f, "btnOK_Click")
+        End Using
+        Assert.Equal("Casual", ann.Staff.PayGroup)
+    End Sub
+
     ''' <summary>Staff import's delete list (frmImportDelete_API): a ticked employee at several sites, listed as MULTIPLE, is taken for a site whose staff list holds them.</summary>
     <Fact>
     Public Sub ImportDeleteTakesATickedEmployeeListedAtSeveralSites()

@@ -34,9 +34,9 @@ Public Class frmBulkImportPayGroupSelect
     End Sub
 
     ''' <summary>
-    ''' Only this constructor fills StaffAPI, which Load and OK read. The list itself is shared
-    ''' rather than copied, so the PayGroup and FixedHours written in OK change the caller's staff
-    ''' items.
+    ''' This constructor fills StaffAPI, which Load and OK read (Load copies a non-API list into
+    ''' it). The list itself is shared rather than copied, so the PayGroup and FixedHours written
+    ''' in OK change the caller's staff items.
     ''' </summary>
     Public Sub New(ByVal CheckForBlankPayGroups As Boolean, ByRef StaffAPI As SortedList(Of String, SortedList(Of String, Core.StaffListItem)), ByVal AwardDetails As SortedList(Of String, clGroups), ByVal SiteBatches As SortedList(Of String, String), ByVal GroupsWithFixedHoursByEmployee As List(Of String))
 
@@ -81,6 +81,11 @@ Public Class frmBulkImportPayGroupSelect
                                 ' narrowed.
                                 Me.StaffAPI(CompanyID).Item(StaffCode).FixedHours = CSng(FixedHours)
                             End If
+                        End If
+                        'Copy The Changes Back To A Non-API Staff Member
+                        If Me.StaffNonAPI.ContainsKey(CompanyID) AndAlso Me.StaffNonAPI(CompanyID).ContainsKey(StaffCode) Then
+                            Me.StaffNonAPI(CompanyID)(StaffCode).Staff.PayGroup = PayGroup
+                            Me.StaffNonAPI(CompanyID)(StaffCode).Staff.FixedHours = Me.StaffAPI(CompanyID)(StaffCode).FixedHours
                         End If
                     End If
                 End If
@@ -152,6 +157,16 @@ Public Class frmBulkImportPayGroupSelect
             Me.cbPayGroups.Visible = False
             Me.lblPayGroup.Visible = False
         End If
+
+        'Copy The Non-API Staff Into StaffAPI, Which The Grid And OK Read
+        For x As Integer = 0 To Me.StaffNonAPI.Count - 1
+            Dim CompanyID As String = Me.StaffNonAPI.Keys(x)
+            If Me.StaffAPI.ContainsKey(CompanyID) = False Then Me.StaffAPI.Add(CompanyID, New SortedList(Of String, Core.StaffListItem))
+            For Each StaffCode As String In Me.StaffNonAPI(CompanyID).Keys
+                Dim Staff As clStaff.Entry = Me.StaffNonAPI(CompanyID)(StaffCode).Staff
+                Me.StaffAPI(CompanyID)(StaffCode) = New Core.StaffListItem With {.ExternalPayrollCode = Staff.ExternalPayrollCode, .FirstName = Staff.FirstName, .Surname = Staff.Surname, .PayGroup = Staff.PayGroup, .FixedHours = Staff.FixedHours}
+            Next
+        Next
 
         'Create The Grid
         With grdStaff
