@@ -167,6 +167,21 @@ Public Class StaffTests
         Assert.Equal("Casual", ann.Staff.PayGroup)
     End Sub
 
+    ''' <summary>Bulk import's pay group dialog: the fixed hours entered for a member keyed as the staff file read keys them (frmBulkImport_API.ReadStaffListFile) are set at OK.</summary>
+    <Fact>
+    Public Sub BulkImportFixedHoursAreSetOnAMemberReadFromTheStaffFile()
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = Cafe})
+        Dim ann As New Core.StaffListItem With {.ExternalPayrollCode = "E100", .FirstName = "Ann", .Surname = "Lee", .PayGroup = "Salaried"}
+        Dim staff As New SortedList(Of String, SortedList(Of String, Core.StaffListItem)) From {{Cafe, New SortedList(Of String, Core.StaffListItem) From {{"E100" & ChrW(61548) & "Ann" & ChrW(61548) & "Lee", ann}}}}
+        Using f As New frmBulkImportPayGroupSelect(False, staff, New SortedList(Of String, clGroups), New SortedList(Of String, String) From {{Cafe, ""}}, New List(Of String) From {"Salaried"})
+            Member(f, "frmChangeStaffPayGroup_Load")
+            CType(Member(f, "grdStaff"), C1.Win.C1FlexGrid.C1FlexGrid).Rows(1).Item("Fixed Hours") = 38.0
+            Member(f, "btnOK_Click")
+        End Using
+        Assert.Equal(38.0F, ann.FixedHours)
+    End Sub
+
     ''' <summary>Staff import's delete list (frmImportDelete_API): a ticked employee at several sites, listed as MULTIPLE, is taken for a site whose staff list holds them.</summary>
     <Fact>
     Public Sub ImportDeleteTakesATickedEmployeeListedAtSeveralSites()

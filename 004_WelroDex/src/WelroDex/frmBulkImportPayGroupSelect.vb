@@ -63,10 +63,8 @@ Public Class frmBulkImportPayGroupSelect
             ' Rows left with an empty PayGroup keep their original staff values.
             If grdStaff.Rows(y).Item("PayGroup") <> "" Then
                 Dim CompanyID As String = CStr(grdStaff.Rows(y).Item("Company User ID"))
-                ' This rebuilds the StaffAPI key as ExternalPayrollCode & " " & FirstName & " " &
-                ' Surname, for example "<code> <first> <surname>". A row whose staff key has any
-                ' other form finds no match at the next lookup and is skipped without notice.
-                Dim StaffCode As String = CStr(grdStaff.Rows(y).Item("Employee Code") & " " & grdStaff.Rows(y).Item("Name"))
+                ' The row holds the StaffAPI key it was loaded from, whatever its form.
+                Dim StaffCode As String = CStr(grdStaff.Rows(y).UserData)
                 Dim PayGroup As String = CStr(grdStaff.Rows(y).Item("PayGroup"))
                 Dim FixedHours As Double = CDbl(grdStaff.Rows(y).Item("Fixed Hours"))
                 If Me.StaffAPI.ContainsKey(CompanyID) = True Then
@@ -257,6 +255,7 @@ Public Class frmBulkImportPayGroupSelect
 
                             'Add To Grid
                             .Rows.Add()
+                            .Rows(.Rows.Count - 1).UserData = StaffCode
                             .Rows(.Rows.Count - 1).Item("Employee Code") = Me.StaffAPI(CompanyID)(StaffCode).ExternalPayrollCode
                             .Rows(.Rows.Count - 1).Item("Name") = Me.StaffAPI(CompanyID)(StaffCode).FirstName & " " & Me.StaffAPI(CompanyID)(StaffCode).Surname
                             .Rows(.Rows.Count - 1).Item("Company") = _comodFiles.GarviDex.Sites(SiteNo).FullSiteName
