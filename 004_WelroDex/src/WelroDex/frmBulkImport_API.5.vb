@@ -5,7 +5,8 @@ Partial Public Class frmBulkImport_API
     Private Sub ShowPayGroupSelector(ByRef BulkImportInfo As SortedList(Of String, SortedList(Of String, ObsaTo.Core.StaffListItem)))
         If BulkImportInfo.Count > 0 Then
             Dim SBASitePayGroups As New SortedList(Of String, String) ' Site name -> PayGroup
-            Dim Groups As New SortedList(Of String, clGroups)
+            ' The form's award details, one set of pay groups a batch, as the selector below gets them.
+            Dim Groups As SortedList(Of String, clGroups) = mAwardDetails
 
             Dim StfGroups As List(Of String) = New List(Of String)
 
@@ -28,10 +29,10 @@ Partial Public Class frmBulkImport_API
 
             ' Collect the groups that use fixed hours by employee
             For GrpIndex As Integer = 0 To Groups.Count - 1
-                For Grp As Integer = 0 To Groups(CStr(GrpIndex)).Current.Groups.Count - 1
-                    If Groups(CStr(GrpIndex)).Current.Groups(Grp).UsesFixedHoursByEmployee() Then
-                        If Not StfGroups.Contains(Groups(CStr(GrpIndex)).Current.Groups(Grp).Name) Then
-                            StfGroups.Add(Groups(CStr(GrpIndex)).Current.Groups(Grp).Name)
+                For Grp As Integer = 0 To Groups.Values(GrpIndex).Current.Groups.Count - 1
+                    If Groups.Values(GrpIndex).Current.Groups(Grp).UsesFixedHoursByEmployee() Then
+                        If Not StfGroups.Contains(Groups.Values(GrpIndex).Current.Groups(Grp).Name) Then
+                            StfGroups.Add(Groups.Values(GrpIndex).Current.Groups(Grp).Name)
                         End If
                     End If
                 Next
