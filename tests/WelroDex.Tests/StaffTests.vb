@@ -182,6 +182,23 @@ Public Class StaffTests
         Assert.Equal(38.0F, ann.FixedHours)
     End Sub
 
+    ''' <summary>Bulk staff import's list of ticked rows (frmBulkImport_API.AddToImportStaff) takes a ticked member under the row's site.</summary>
+    <Fact>
+    Public Sub BulkImportListsATickedRowUnderItsSite()
+        _comodFiles.GarviDex = New clGarviDexSettings
+        Using f As New frmBulkImport_API
+            Dim rows = CType(Member(f, "lvwStaff"), ListView)
+            rows.Columns.Clear()
+            For Each heading In {"Name", "PrimarySite", "External Payroll Code"}
+                rows.Columns.Add(heading)
+            Next
+            rows.Items.Add(New ListViewItem({"Ann Lee", Cafe, "E100"}) With {.Tag = Cafe, .Checked = True})
+            Dim ticked As New SortedList(Of String, List(Of String))
+            f.AddToImportStaff(ticked)
+            Assert.Equal(1, ticked(Cafe).Count)
+        End Using
+    End Sub
+
     ''' <summary>Staff import's delete list (frmImportDelete_API): a ticked employee at several sites, listed as MULTIPLE, is taken for a site whose staff list holds them.</summary>
     <Fact>
     Public Sub ImportDeleteTakesATickedEmployeeListedAtSeveralSites()

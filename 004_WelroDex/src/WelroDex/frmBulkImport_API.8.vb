@@ -76,7 +76,7 @@ Partial Public Class frmBulkImport_API
                         If aStaff.ExternalPayrollCode <> "" Then
                             ExtPayCodeIndex = IndexOfExternalPayrollCode(siteStaff, site, aStaff.ExternalPayrollCode, True, False, False)
                         Else
-                            ExtPayCodeIndex = IndexOfName(site, siteStaff, aStaff.FirstName & Chr(4832) & aStaff.Surname, False, True, False, True, "", False)
+                            ExtPayCodeIndex = IndexOfName(site, siteStaff, aStaff.FirstName & CStr(LookupByIndex(4832)) & aStaff.Surname, False, True, False, True, "", False)
                         End If
                     Else
                         ExtPayCodeIndex = FindStaffIndex(siteStaff, GetStaffCode(aStaff), True)
@@ -254,7 +254,7 @@ Partial Public Class frmBulkImport_API
                             iExtPayPWCode = ColumnHeadingIndexes("External Payroll Code")
                         End If
 
-                        outImportedStaff(itmX.Tag).Add(itmX.SubItems(iNameColumn).Text & Chr(4832) & itmX.SubItems(iSiteColumn).Text & Chr(4832) & itmX.SubItems(iExtPayPWCode).Text)
+                        outImportedStaff(itmX.Tag).Add(itmX.SubItems(iNameColumn).Text & CStr(LookupByIndex(4832)) & itmX.SubItems(iSiteColumn).Text & CStr(LookupByIndex(4832)) & itmX.SubItems(iExtPayPWCode).Text)
 
                     End If
                 End If
