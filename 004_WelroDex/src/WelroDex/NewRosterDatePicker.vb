@@ -186,9 +186,9 @@ Public Class NewRosterDatePicker
             background = SystemColors.ControlDark
         End If
         If ENABLE_REBRAND Then
-            pb_LockIcon = AppResources.ImageResources.Tick_Rebrand
+            pb_LockIcon = AppResources.ImageResources.Lock_Black
         Else
-            pb_LockIcon = AppResources.ImageResources.Tick_Black
+            pb_LockIcon = AppResources.ImageResources.Lock_Black
         End If
         Dim pnl As Panel = pnlImage
         ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, pb_LockIcon, New Rectangle(0, 0, pnl.Width, pnl.Height), background)
