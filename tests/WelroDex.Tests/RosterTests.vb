@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports ObsaTo
 Imports WelroDex
@@ -386,6 +387,21 @@ Public Class RosterTests
         Finally
             _comodFiles.Access = New clAccess
         End Try
+    End Sub
+
+    ''' <summary>Splits copied from a roster strip (RosterStrip's Copy) paste into another strip (its Paste) at the same times.</summary>
+    <Fact>
+    Public Sub SplitsCopiedFromAStripPasteIntoAnother()
+        Settings()
+        _comodFiles.Access = New clAccess
+        Dim make = Function() New RosterStrip(False, New clPeriod(6, 0, 23, 0), 6, 15, 15, 0, "", 60, Color.Black, Color.White, Color.Black, Color.White, False, False, False, False, Nothing, Nothing, False)
+        Using source = make(), target = make()
+            source.AddSplit(New List(Of clPeriod), New clPeriod(9, 0, 13, 0), "", "", "", False)
+            source.AddSplit(New List(Of clPeriod), New clPeriod(14, 0, 17, 30), "", "", "", False)
+            CType(Member(source, "tsmiCopy"), ToolStripMenuItem).PerformClick()
+            CType(Member(target, "tsmiPaste"), ToolStripMenuItem).PerformClick()
+            Assert.Equal({540, 780, 840, 1050}, target.GetSplits.SelectMany(Function(p) {p.StartTime.MinutesSinceMidnight, p.EndTime.MinutesSinceMidnight}))
+        End Using
     End Sub
 
     ' ---- rules ----

@@ -215,8 +215,8 @@ Partial Public Class RosterStrip
 
     Private Sub CopyToClipboard()
 
-        ' Each copied split becomes start?end?dept?role?endShiftType, with times in minutes since
-        ' midnight, and the splits are joined by "?". For example 480?720?DeptA?RoleB?0.
+        ' Each copied split becomes start~end~dept~role~endShiftType, with times in minutes since
+        ' midnight, and the splits are joined by "~". For example 480~720~DeptA~RoleB~0.
         Dim sOut As String = ""
         Dim Trav As Integer
         Dim UserDepts As Boolean
@@ -250,24 +250,24 @@ Partial Public Class RosterStrip
                     If Me.Splits(Trav).Span IsNot Nothing Then
 
                         If sOut <> "" Then
-                            sOut = sOut & "?"
+                            sOut = sOut & "~"
                         End If
 
                         sOut = sOut & Me.Splits(Trav).Span.StartTime.MinutesSinceMidnight.ToString
-                        sOut = sOut & "?" & Me.Splits(Trav).Span.EndTime.MinutesSinceMidnight.ToString
-                        sOut = sOut & "?"
+                        sOut = sOut & "~" & Me.Splits(Trav).Span.EndTime.MinutesSinceMidnight.ToString
+                        sOut = sOut & "~"
 
                         If Me.Splits(Trav).DeptIndex <> -1 Then
                             sOut = sOut & Me.msDeptList(Me.Splits(Trav).DeptIndex)
                         End If
 
-                        sOut = sOut & "?"
+                        sOut = sOut & "~"
 
                         If Me.Splits(Trav).RoleIndex <> -1 Then
                             sOut = sOut & Me.msRoleList(Me.Splits(Trav).RoleIndex).Name
                         End If
 
-                        sOut = sOut & "?"
+                        sOut = sOut & "~"
                         sOut = sOut & CStr(Me.Splits(Trav).EndShiftType)
 
                     End If

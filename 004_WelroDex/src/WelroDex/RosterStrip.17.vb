@@ -16,7 +16,7 @@ Partial Public Class RosterStrip
 #Region "Context Menu"
 
 
-    Private Sub tsmiPaste_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsmiPaste_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsmiPaste.Click
         Dim SpitArray() As String = My.Computer.Clipboard.GetText().Split(New Char() {"~"c})
         Dim NoSplits As Boolean
         Dim SplitType As String
