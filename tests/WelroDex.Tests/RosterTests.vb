@@ -404,6 +404,23 @@ Public Class RosterTests
         End Using
     End Sub
 
+    ''' <summary>The staff count strip (StaffStrip) lays out every hour label when a resize waiting in the queue runs while Initialise builds them.</summary>
+    <Fact>
+    Public Sub StaffStripResizedWhileBuildingLaysOutEveryHour()
+        Settings()
+        Dim span As New clPeriod(8, 0, 12, 0)
+        Using f As New Form
+            Dim strip As New StaffStrip(400, 20, span, 15) With {.Parent = f}
+            f.Show()
+            ' Initialise runs pending messages between its labels, so the queued resize runs mid-build.
+            Dim resize = strip.BeginInvoke(Sub() Member(strip, "StaffStrip_Resize"))
+            strip.Initialise(400, 20, span, 15)
+            strip.EndInvoke(resize)
+            Dim blocks As New clBlocks(span, 15, 400)
+            Assert.Equal({blocks(0).Left, blocks(4).Left, blocks(8).Left, blocks(12).Left}, CType(Member(strip, "lblCount"), Label()).Select(Function(l) l.Left))
+        End Using
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>Clock times of an entry sort by time, a clock-out before a clock-in at the same minute, wherever they stood.</summary>

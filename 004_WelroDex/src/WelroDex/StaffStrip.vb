@@ -206,7 +206,9 @@ Public Class StaffStrip
                 If ((Me.mBlocks(i).Span).StartTime).Minute = 0 Then
                     ' Same test as in Initialise, so label j lines up with the j-th whole hour
                     ' here too.
-                    If (i + BlockMultiplier <= Me.mBlocks.Count) Then
+                    ' A label Initialise has not built yet (its loop runs pending messages) is left
+                    ' for Initialise to place.
+                    If (i + BlockMultiplier <= Me.mBlocks.Count) AndAlso Me.lblCount(j) IsNot Nothing Then
                         lbl = Me.lblCount(j)
 
                         lbl.SetBounds(Me.mBlocks(i).Left, 0, (BlockMultiplier * Me.mBlocks(i).Width), Me.Height)
