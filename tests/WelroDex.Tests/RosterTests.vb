@@ -421,6 +421,14 @@ Public Class RosterTests
         End Using
     End Sub
 
+    ''' <summary>A skin made in the Material style (clsSkin2) gives buttons its black text, also on a dark theme.</summary>
+    <Fact>
+    Public Sub MaterialSkinGivesButtonsBlackText()
+        Dim skin As New clsSkin2(clsSkin2.ethemeColors.Darken, clsSkin2.eThemeDisplayStyle.Material)
+        Assert.Equal(Color.Black.ToArgb, skin.CurrentTheme.Button.ForeColor.Value.ToArgb)
+        Assert.Equal(Color.White.ToArgb, New clsSkin2(clsSkin2.ethemeColors.Darken, clsSkin2.eThemeDisplayStyle.Metro).CurrentTheme.Button.ForeColor.Value.ToArgb)
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>Clock times of an entry sort by time, a clock-out before a clock-in at the same minute, wherever they stood.</summary>

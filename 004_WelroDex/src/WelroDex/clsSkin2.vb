@@ -201,15 +201,14 @@ Partial Public Class clsSkin2
     End Sub
 
     ''' <summary>
-    ''' Themes are built before DisplayStyle is assigned, so BuildTheme sees the field's initial
-    ''' Metro value, not the argument.
+    ''' DisplayStyle is assigned before the themes are built, so BuildTheme sees the argument.
     ''' </summary>
     Public Sub New(ByVal ThisTheme As ethemeColors, ByVal DisplayStyle As eThemeDisplayStyle, Optional ByVal isModifying As Boolean = False)
+        Me.DisplayStyle = DisplayStyle
         BuildColorSchemes()
         CurrentThemeEnum = ThisTheme
         ThisForm = Nothing
         _borderEnabled = isModifying
-        Me.DisplayStyle = DisplayStyle
     End Sub
 
     Public Sub SkinFormPlain()
