@@ -79,12 +79,9 @@ Partial Public Class clsSiteFiles
             result = CType(GetFunctionResult(AvailabilityCache), clAvailability)
             Return result
         End If
-        ' Cleared whenever the range changed or the result aged, so the check below always
-        ' reloads for this FromDate/EndDate pair.
-        AvailabilityV1 = Nothing
-        If AvailabilityV1 Is Nothing Then
-            _GetAvailability_V1_ForSite(FromDate, EndDate)
-        End If
+        ' A dirty cache (another range, or an aged result) always reloads for this FromDate/EndDate
+        ' pair; the load replaces AvailabilityV1.
+        _GetAvailability_V1_ForSite(FromDate, EndDate)
         ' The range is recorded before the result is stored, so the next call with the same two
         ' dates takes the early return above.
         AvailabilityCache(CStr(LookupFunctionValue(67464))) = FromDate
