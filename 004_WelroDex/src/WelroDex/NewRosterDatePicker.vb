@@ -185,11 +185,8 @@ Public Class NewRosterDatePicker
         Else
             background = SystemColors.ControlDark
         End If
-        If ENABLE_REBRAND Then
-            pb_LockIcon = AppResources.ImageResources.Lock_Black
-        Else
-            pb_LockIcon = AppResources.ImageResources.Lock_Black
-        End If
+        ' There is one lock image, for the rebrand too.
+        pb_LockIcon = AppResources.ImageResources.Lock_Black
         Dim pnl As Panel = pnlImage
         ColorImaging.UiHelpers.DrawImageWithReplacedColor(e.Graphics, pb_LockIcon, New Rectangle(0, 0, pnl.Width, pnl.Height), background)
         pnl = Nothing
