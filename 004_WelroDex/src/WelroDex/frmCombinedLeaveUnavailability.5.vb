@@ -3,8 +3,6 @@ Namespace WelroDex
         Inherits Form
         Implements Global.Availability.Dialogs.AvailabilityForm.AvailabilityUpdater
 
-        Private _staffByDepartment As SortedList(Of String, List(Of String))
-
         Public Sub MakeFilteredStaffList()
             If Not FiltersPresent() Then
                 ' Refills only when the count differs from all keys but one. Contains keeps the
