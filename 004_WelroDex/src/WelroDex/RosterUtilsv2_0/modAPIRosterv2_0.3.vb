@@ -45,8 +45,7 @@ Partial Public Module modAPIRosterv2_0
                 End Try
 
                 Try
-                    ' The location's install code, API key and secret and sign-in tokens stay out of the e-mail.
-                    sELData = JSON_Serialise(New With {AppCredentials.Server, AppCredentials.Username, AppCredentials.LocationName, AppCredentials.APILocId, AppCredentials.LastDiskSpaceNotification, AppCredentials.UserType})
+                    sELData = JSON_Serialise(LocationForSupportEmail())
                 Catch ex As Exception
                     sELData = ex.ToString()
                 End Try
@@ -274,8 +273,7 @@ Partial Public Module modAPIRosterv2_0
                 End Try
 
                 Try
-                    ' The location's install code, API key and secret and sign-in tokens stay out of the e-mail.
-                    sLocalData = JSON_Serialise(New With {AppCredentials.Server, AppCredentials.Username, AppCredentials.LocationName, AppCredentials.APILocId, AppCredentials.LastDiskSpaceNotification, AppCredentials.UserType})
+                    sLocalData = JSON_Serialise(LocationForSupportEmail())
                 Catch ex As Exception
                     sLocalData = ex.ToString()
                 End Try
@@ -422,6 +420,10 @@ Partial Public Module modAPIRosterv2_0
 
 #End Region
 
+    ''' <summary>The location as the support e-mails give it: without its install code, API key and secret or sign-in tokens.</summary>
+    Private Function LocationForSupportEmail() As Object
+        Return New With {AppCredentials.Server, AppCredentials.Username, AppCredentials.LocationName, AppCredentials.APILocId, AppCredentials.LastDiskSpaceNotification, AppCredentials.UserType}
+    End Function
 
 End Module
 End Namespace
