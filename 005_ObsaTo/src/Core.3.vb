@@ -198,11 +198,8 @@ Partial Public Class Core
     'Provision only returns the result status (Succeeded etc) then we must call again to get the key, for security.
     If Not SendAPIQuery(RequestType.POST, "", Client, "FlareHR", "", New Query("Live", Not UseFlareSandbox, "Provision", Email, "Company", Company, "FirstName", FirstName, "Surname", Surname, "ABNACN", ABNorACN, "Address1", Address1, "Address2", Address2, "City", City, "State", State, "Postcode", Postcode, "Phone", Phone, "DefaultSuperFundUSI", DefaultSuperFundUSI), outError, "", Nothing, Nothing) Then Return False
 
-    Dim result As FlareAPIKey = Nothing
     ' The key is read in a second call, as the provisioning call returns only its status.
-    If Not SendAPIQuery(RequestType.GET, "", Client, "FlareHR", result, New Query("Live", Not UseFlareSandbox), outError, "", Nothing, Nothing) Then Return False
-    If result.Error = "" Then SetFlareDetails(Client, result)
-    Return True
+    Return CheckFlareProvisioningStatus(UseFlareSandbox, Client, False, "", outError)
   End Function
   Public Function CheckFlareProvisioningStatus(UseFlareSandbox As Boolean, Client As String, ByRef outStillProvisioning As Boolean, ByRef outProvisioningStatus As String, ByRef outError As String) As Boolean
     Dim result As FlareAPIKey = Nothing
