@@ -1281,17 +1281,7 @@ Namespace WelroDex
 
         Private Sub Columns_ColumnsCleared() Handles mListViewColumns.ColumnsCleared
 
-            Dim iLast As Integer = Me.mNodes.Count - 1
-            Dim iIndex As Integer = 0
-
-            While iIndex <= iLast
-
-                Me.mNodes(iIndex).ClearSubItems()
-                Me.RecursivelyClearSubItems(Me.mNodes(iIndex).Nodes)
-
-                iIndex = iIndex + 1
-
-            End While
+            Me.RecursivelyClearSubItems(Me.mNodes)
 
         End Sub
 
