@@ -265,7 +265,6 @@ Namespace WelroDex
 
             'Projected Sales Per Labour Hour
             Dim dprojSalesPerHour As New List(Of Single)
-            dTotal = 0
             ' The last pass, at index 7 (14 for a fortnight), gives the total: week sales divided by
             ' week hours, not a sum of the daily rates.
             For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))
@@ -281,7 +280,6 @@ Namespace WelroDex
 
             'Actual Sales Per Labour Hour
             Dim dactualSalesPerHour As New List(Of Single)
-            dTotal = 0
             ' As above, the last pass gives the week total.
             For iDay As Integer = 0 To CInt(IIf(_comodFiles.GarviDex.FortnightlyRoster, 14, 7))
                 Dim dPerHour As Single = dactualSalesDaily(iDay) / dactualHoursDaily(iDay)
