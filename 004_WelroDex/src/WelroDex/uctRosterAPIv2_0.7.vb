@@ -55,8 +55,9 @@ Namespace WelroDex
             Dim oldControls(pnlStaffCount.Controls.Count - 1) As Control
             pnlStaffCount.Controls.CopyTo(oldControls, 0)
             pnlStaffCount.Controls.Clear()
+            Dim keptControls() As Control = {btnExpandStaffStrip, chkShowRatio, lblStaff, lblNewLookStaffBorder, _totalHoursLabel}
             For Each oldControl As Control In oldControls
-                If Array.IndexOf(New Control() {btnExpandStaffStrip, chkShowRatio, lblStaff, lblNewLookStaffBorder, _totalHoursLabel}, oldControl) < 0 Then
+                If Array.IndexOf(keptControls, oldControl) < 0 Then
                     oldControl.Dispose()
                 End If
             Next
