@@ -128,4 +128,22 @@ Public Class AccrualImportTests
         End Try
     End Sub
 
+    ''' <summary>A cancelled file picker stops the Micropay import: the user is told once, and the import does not go on to report the missing file.</summary>
+    <Fact>
+    Public Sub CancelledFilePicker_StopsTheImport()
+        Dim boxes = 0
+        Using f As New frmImportAccruals, t As New Timer With {.Interval = 100}
+            ' Cancels the picker and closes each message, as its user would.
+            AddHandler t.Tick, Sub()
+                                   For Each box In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                       boxes += 1
+                                       box.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            Member(f, "ProcessAccrualImport")
+            Assert.Equal(2, boxes)
+        End Using
+    End Sub
+
 End Class

@@ -47,6 +47,7 @@ Partial Public Class frmImportAccruals
             filePath = DownloadAccrualFile()
         ElseIf AppSettings.ControlHelpers.CaptureInProgress Then
             filePath = SelectImportFile()
+            If filePath = "" Then Exit Sub
         End If
 
         ' This progress range covers only the file read. It is reset before being switched to the

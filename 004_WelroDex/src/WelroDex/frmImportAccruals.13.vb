@@ -11,6 +11,7 @@ Partial Public Class frmImportAccruals
         Dim lngUpper As Integer, lngMap As Integer, VarSite As String, MappedSite As String
 
         pbDate = SelectImportFile()
+        If pbDate = "" Then Exit Sub
         SetProgressRange(100)
 
         Pay = New clImportAccruals
