@@ -33,9 +33,8 @@ Partial Public Class frmImportAccruals
 
         If Not logAndContinue Then
             MessageDialogs.MessageBoxCompat.ShowMessage(Me, "Failed to find fieldname '" & fieldName & "' in template '" & TemplateName & "'.", MsgBoxStyle.OkOnly, Nothing)
+            Me.Close()
         End If
-        ' The form closes even when logAndContinue suppresses the message.
-        Me.Close()
         Return False
     End Function
     Private Function ParseAccrualList(ByVal TemplateName As String, ByVal listColumns As XmlNodeList, ByRef fieldValue2 As List(Of XeroAccrualList), ByVal fieldName As String, Optional ByVal logErrAndShowMessage As Boolean = True, Optional ByVal logAndContinue As Boolean = False) As Boolean
