@@ -209,4 +209,23 @@ Public Class SalesMessagesTests
                 End Sub)
     End Sub
 
+    ''' <summary>The delete icon beside an attachment in the message centre takes that attachment off the list.</summary>
+    <Fact>
+    Public Sub MessageCentreDeleteIconRemovesItsAttachment()
+        Dim f = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(frmNewLookMessageCentre)), frmNewLookMessageCentre)
+        GC.SuppressFinalize(f)
+        Dim file = IO.Path.GetTempFileName
+        Try
+            Dim paths As New List(Of String) From {file}
+            GetType(frmNewLookMessageCentre).GetField("_attachmentPaths", All).SetValue(f, paths)
+            Dim panel As New Panel
+            GetType(frmNewLookMessageCentre).GetProperty("PnlAttachments", All).SetValue(f, panel)
+            f.LoadAttachments()
+            f.DelAttachment(panel.Controls(0).Controls.OfType(Of PictureBox).Single, EventArgs.Empty)
+            Assert.Empty(paths)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

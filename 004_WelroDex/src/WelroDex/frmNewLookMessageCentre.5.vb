@@ -227,9 +227,9 @@ Partial Public Class frmNewLookMessageCentre
     End Sub
 
     Public Sub DelAttachment(sender As Object, e As EventArgs)
-        ' The delete control's Name holds the attachment path. A name not found in the list leaves
+        ' The delete control's Tag holds the attachment path. A path not found in the list leaves
         ' everything unchanged.
-        Dim intAttachmentIndex As Integer = _attachmentPaths.IndexOf(sender.name)
+        Dim intAttachmentIndex As Integer = _attachmentPaths.IndexOf(sender.Tag)
         If intAttachmentIndex < 0 Then Exit Sub
         _attachmentPaths.RemoveAt(intAttachmentIndex)
         LoadAttachments()
