@@ -98,9 +98,8 @@ Partial Public Class frmNewLookMessageCentre
             sql = sql & StringTable.StringTable.GetMessageText(888894) & _sqlUtils.Squote(_attachmentFolder)
         End If
 
-        ' In staff mode there is one target per flagged row, so a department appears once for each
-        ' selected staff member in it.
-        targets = staffDepartments
+        ' In staff mode there is one target per flagged row: that row's staff code.
+        targets = staffCodes
         section = StringTable.StringTable.GetMessageText(50742)
         If rdNoteToDepartment.Checked Then
             targets = departments
