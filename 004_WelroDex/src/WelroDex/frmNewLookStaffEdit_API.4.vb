@@ -56,7 +56,7 @@ Partial Public Class frmNewLookStaffEdit_API
             CurrTax.ExtraWithholdingCentsPerPay = 0
         End If
 
-        CurrTax.TaxOffset = CInt(updOffset.Value)
+        CurrTax.TaxOffset = If(chkTaxOffset.Checked, CInt(updOffset.Value), 0)
 
         If chkTaxOffset.Checked AndAlso chkPensioner.Checked Then
             CurrTax.PensionerStatus = CType(CInt(cboPensioner.SelectedValue), PensionerStatus)
