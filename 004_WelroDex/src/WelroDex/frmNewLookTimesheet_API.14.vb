@@ -4,11 +4,12 @@ Partial Public Class frmNewLookTimesheet_API
 	Implements _comodMain.iSubmitTimesheetForm, frmNewLookTimesheet_API.INewLookTimesheet
 
 	''' <summary>
-	''' Clicks on grid columns with no matching pay group column, or with no percentage to add, do
-	''' not trigger a recalculation.
+	''' Clicks on header cells, on grid columns with no matching pay group column, or with no
+	''' percentage to add, do not trigger a recalculation.
 	''' </summary>
 	Private Sub OnGridCellClick(sender As Object, e As DataGridViewCellEventArgs)
 		Dim colIndex As Integer = -1
+		If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
 		Dim colName As String = ngrSubmit.Columns(e.ColumnIndex).Name
 
 		For i As Integer = 0 To _payGroup.Columns.Count - 1

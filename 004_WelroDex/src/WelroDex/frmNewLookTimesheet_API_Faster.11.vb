@@ -18,6 +18,7 @@ Partial Public Class frmNewLookTimesheet_API_Faster
 
 
     Private Sub HandleCellClick(ByVal a As Object, ByVal b As System.Windows.Forms.DataGridViewCellEventArgs)
+        If b.RowIndex < 0 OrElse b.ColumnIndex < 0 Then Exit Sub
         Dim str As String = ngrSubmit.Columns(b.ColumnIndex).Name
         Dim idx As Integer = -1
         Dim lastColIdx As Integer = _payGroup.Columns.Count - 1
