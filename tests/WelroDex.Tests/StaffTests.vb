@@ -213,4 +213,40 @@ Public Class StaffTests
         End Using
     End Sub
 
+    ''' <summary>Payroll-file staff import (frmImportMeridianStaff_API): a new start at a site paid through a main site loads the main site's pay group batch.</summary>
+    <Fact>
+    Public Sub ImportedNewStartAtASiteWithAMainPayrollSiteLoadsTheMainSitesPayGroups()
+        Dim batches = _comodFiles.Batches, groups = _comodFiles.Groups
+        ' The staff write locks the form by control names read through hidden text; with the waiting overlay up it leaves the form alone.
+        Dim overlay = GetType(clStaff).Assembly.GetType("AppSettings.ControlHelpers", True).GetField("_overlayShown", All)
+        overlay.SetValue(Nothing, True)
+        Try
+            WithApi(Sub(api)
+                        Settings(api)
+                        _comodFiles.GarviDex.UsePayGroupBatches = True
+                        _comodFiles.GarviDex.PortalURL = "http://127.0.0.1:1"
+                        modSportal.WhichSportalServer = "http://127.0.0.1:1"
+                        _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = Cafe, .PayGroupBatch = "Main"})
+                        _comodFiles.GarviDex.Sites.Add(New clGarviDexSettings.clSite With {.SiteName = "harbourbar", .PayGroupBatch = "Bar", .SeparatePayrollForMainSite = Cafe})
+                        _comodFiles.Batches = New clBatches
+                        For Each batch In {"Main", "Bar"}
+                            Dim g As New clGroups
+                            g.Current.Groups.Add(New clGroups.clGroup With {.Name = batch & " casual"})
+                            _comodFiles.Batches.Add(batch, g)
+                        Next
+                        Using f As New frmImportMeridianStaff_API(False, New clGarviDexSettings With {.PayrollFormat = modEnums.enmPayrollFormat.MICROPAY_MERIDIAN}, New clGlobalSettings)
+                            GetType(frmImportMeridianStaff_API).GetField("_selectedPayGroup", All).SetValue(f, New clGroups.clPayGroup)
+                            Dim row = Enumerable.Repeat("", 16).ToArray
+                            row(0) = "-" : row(3) = "Lee" : row(4) = "Ann" : row(6) = "20" : row(12) = "harbourbar"
+                            Assert.True(CBool(Member(f, "AddStaffMember_NewTABS", New Core.StaffList, New Core.StaffList, "harbourbar", New List(Of String()) From {row}, 0, 0, New List(Of frmImportDelete_API.delInfo), "")))
+                        End Using
+                        Assert.Equal("Main casual", _comodFiles.Groups.Current.Groups(0).Name)
+                    End Sub)
+        Finally
+            overlay.SetValue(Nothing, False)
+            _comodFiles.Batches = batches
+            _comodFiles.Groups = groups
+        End Try
+    End Sub
+
 End Class

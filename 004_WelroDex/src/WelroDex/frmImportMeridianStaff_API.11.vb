@@ -176,10 +176,10 @@ Partial Public Class frmImportMeridianStaff_API
                         End If
                     End If
 
-                    ' Pay groups are read for the site's batch only when batches are in use and a
+                    ' Pay groups are read for that batch only when batches are in use and a
                     ' batch name was found. Otherwise they are read with an empty name.
                     If (GarviDex.UsePayGroupBatches = True) AndAlso (SiteIndex <> -1) AndAlso (strPayGroup <> "") Then
-                        CentralisedReadPayGroups(GarviDex.Sites(SiteIndex).PayGroupBatch)
+                        CentralisedReadPayGroups(strPayGroup)
                     Else
                         CentralisedReadPayGroups("")
                     End If
