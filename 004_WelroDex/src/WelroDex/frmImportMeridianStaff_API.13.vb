@@ -383,7 +383,7 @@ Partial Public Class frmImportMeridianStaff_API
                         If existingStaff.Items(staffItemIndex).Sites(0) = site Then
                             Dim rosterCode As String = existingStaff.Items(staffItemIndex).ExternalPayrollCode.Trim
 
-                            If _isImporting Then
+                            If _isImporting AndAlso (_softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_DALSALIO OrElse _softwareSettings.PayrollFormat = enmPayrollFormat.MICROPAY_MERIDIAN) Then
                                 ' This padding has to match the padding applied to sheet codes
                                 ' above, or a roster code and its sheet code never compare equal
                                 ' and the person is wrongly listed as departed.
