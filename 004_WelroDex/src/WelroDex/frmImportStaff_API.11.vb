@@ -103,7 +103,7 @@ Partial Public Class frmImportStaff_API
 
                     If gotRecord Then
 
-                        payrollCode = ""
+                        payrollCode = employeeRecord.EmployeeID.value
                         fName = employeeRecord.MainContact.FirstName.value
                         sName = employeeRecord.MainContact.LastName.value
                         dobString = ""
