@@ -93,7 +93,7 @@ Partial Public Class frmImportStaff_API
         End If
 
         For x As Integer = 0 To Staff.Count - 1
-            ExternalKey = ""
+            ExternalKey = Staff.Item(x).EmployeeInfo.ContactId
             LastName = Staff.Item(x).EmployeeInfo.SurnameBusinessName
             FirstName = Staff.Item(x).EmployeeInfo.FirstNameBranchName
             DOB = ""
