@@ -213,7 +213,7 @@ Partial Public Class frmImportStaff_API
                         ' Staff are matched by payroll code when that option is chosen, otherwise
                         ' by full name.
                         If CType(GetPayrollCodeRadio(Me), RadioButton).Checked Then
-                            idx = App.RosterHelpers.CurrentStaff.IndexOfExternalPayrollCode(LookupKey, payrollCode, False)
+                            idx = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(_staffList, LookupKey, payrollCode, False, False, False)
                         Else
                             muc = New clStaff.Entry
                             muc.Surname = sName

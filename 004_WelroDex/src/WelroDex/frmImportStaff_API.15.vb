@@ -151,7 +151,7 @@ Partial Public Class frmImportStaff_API
             'does staff exists
             StaffIDX = -1
             If rdoPayrollCode.Checked Then
-                StaffIDX = App.RosterHelpers.CurrentStaff.IndexOfExternalPayrollCode(LookupKey, ExternalKey, False)
+                StaffIDX = StaffUtilsv2_0.modAPIStaffv2_0.IndexOfExternalPayrollCode(_staffList, LookupKey, ExternalKey, False, False, False)
             Else
                 rStaff = New clStaff.Entry
                 rStaff.Surname = LastName
