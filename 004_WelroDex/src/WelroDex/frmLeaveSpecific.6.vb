@@ -124,7 +124,7 @@ Namespace WelroDex
 
             ' A zero portal id means each affected request is updated on its own; a non-zero id
             ' sends one update for the whole period below instead.
-            If CDbl(PortalLeaveRequestId) = 0 Then
+            If Val(PortalLeaveRequestId) = 0 Then
 
                 'go through each of the requests that had dates removed
                 For Each LeaveReqLoop In RequestsToModify.Keys
@@ -221,7 +221,7 @@ Namespace WelroDex
 
             End If
 
-            If CDbl(PortalLeaveRequestId) <> 0 Then
+            If Val(PortalLeaveRequestId) <> 0 Then
                 TotalMinutes = 0
                 ' Every date for this staff member between StartDate and EndDate is reported, not
                 ' just the edited ones.
