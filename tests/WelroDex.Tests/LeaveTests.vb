@@ -123,6 +123,34 @@ Public Class LeaveTests
         End Using
     End Sub
 
+    ''' <summary>Saving leave opened with no portal request, after the days of two requests were taken out, gives each request its own note; nothing is sent (changes to the server are off).</summary>
+    <Fact>
+    Public Sub SavingLeaveGivesEachRemovedRequestOnlyItsOwnNote()
+        _comodMain.gLeaveDates = New clsLeaveDates
+        Dim old As New clsLeaveDates
+        For Each d In {LeaveDay("7", Monday, "9-17 Annual"), LeaveDay("8", Monday.AddDays(1), "9-17 Annual")}
+            d.ReqId = If(d.getStaffCode = "7", 1, 2)
+            _comodMain.gLeaveDates.addLeaveDate(d)
+            old.addLeaveDate(d)
+        Next
+        Dim frm = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(frmLeaveSpecific))
+        GC.SuppressFinalize(frm)
+        For Each f In {"WeekendDates", "LeaveDates", "DeptCode", "PayGroupName"}
+            GetType(frmLeaveSpecific).GetField(f, All).SetValue(frm, If(f = "WeekendDates", old, If(f = "LeaveDates", CObj(New clsLeaveDates), "")))
+        Next
+        Dim wasOff = Cloud.Session.modSession.DisableChangesToDataOnServer
+        Cloud.Session.modSession.DisableChangesToDataOnServer = True
+        Try
+            Member(frm, "SaveInfo")
+        Catch ex As Reflection.TargetInvocationException When ex.InnerException.StackTrace.Contains("SaveLeaveDates")
+            ' The notes are made by then; the save that follows needs a shown form, which this one is not.
+        Finally
+            Cloud.Session.modSession.DisableChangesToDataOnServer = wasOff
+        End Try
+        ' The note for the last request: its own date stamp, not the first request's as well.
+        Assert.True(Date.TryParse(CStr(Member(frm, "PayGroupName")), Nothing), CStr(Member(frm, "PayGroupName")))
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>Timesheet accruals: the top-up comes once, at the start, and a year's weeks only after a year of work.</summary>

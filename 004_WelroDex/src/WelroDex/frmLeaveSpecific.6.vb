@@ -137,9 +137,8 @@ Namespace WelroDex
                         ' is sent with status 23586 and no per-date detail.
                         If LeaveDatesForReq.Count = RequestsToModify(LeaveReqLoop).Count Then
                             NotesForInitialDate = StringTable.StringTable.GetMessageText(774134)
-                            ' PayGroupName is appended to and never reset, so each send carries
-                            ' every note added before it in this call.
-                            PayGroupName = PayGroupName & StringTable.StringTable.GetMessageText(12150) & NotesForInitialDate & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
+                            ' Each request's send carries only its own note.
+                            PayGroupName = StringTable.StringTable.GetMessageText(12150) & NotesForInitialDate & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
                             modSportal.Send_UpdateLeaveRequestStatus(Me, CInt(LeaveReqLoop), StringTable.StringTable.GetMessageText(23586), "", PayGroupName, False, Cloud.Session.modSession.DisableChangesToDataOnServer)
                         Else
                             ' Changed dates replace removed ones where both exist for the same
@@ -178,7 +177,7 @@ Namespace WelroDex
                                 ' Minutes become hours before formatting, so 450 minutes is passed
                                 ' as 7.5.
                                 LeaveDateSet = LeaveDateSet & StringTable.StringTable.GetMessageText(774456) & Format(TotalDeviceMinutes / 60, StringTable.StringTable.GetMessageText(17134)) & StringTable.StringTable.GetMessageText(242170)
-                                PayGroupName = PayGroupName & StringTable.StringTable.GetMessageText(12150) & LeaveDateSet & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
+                                PayGroupName = StringTable.StringTable.GetMessageText(12150) & LeaveDateSet & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
                                 modSportal.Send_UpdateLeaveRequestStatus(Me, CInt(LeaveReqLoop), StringTable.StringTable.GetMessageText(23612), "", PayGroupName, False, Cloud.Session.modSession.DisableChangesToDataOnServer)
                             End If
                         End If
@@ -208,11 +207,11 @@ Namespace WelroDex
                         If NotesForLeaveRequest <> "" Then
                             NotesForLeaveRequest = StringTable.StringTable.GetMessageText(774318) & NotesForLeaveRequest
                             NotesForLeaveRequest = NotesForLeaveRequest & StringTable.StringTable.GetMessageText(774456) & Format(TotalRequestMinutes / 60, StringTable.StringTable.GetMessageText(17134)) & StringTable.StringTable.GetMessageText(242170)
-                            PayGroupName = PayGroupName & StringTable.StringTable.GetMessageText(12150) & NotesForLeaveRequest & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
+                            PayGroupName = StringTable.StringTable.GetMessageText(12150) & NotesForLeaveRequest & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
                             modSportal.Send_UpdateLeaveRequestStatus(Me, CInt(LeaveRequestSplitDateOriginal), StringTable.StringTable.GetMessageText(23612), "", PayGroupName, False, Cloud.Session.modSession.DisableChangesToDataOnServer)
                         Else
                             NotesForLeaveRequest = StringTable.StringTable.GetMessageText(774134)
-                            PayGroupName = PayGroupName & StringTable.StringTable.GetMessageText(12150) & NotesForLeaveRequest & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
+                            PayGroupName = StringTable.StringTable.GetMessageText(12150) & NotesForLeaveRequest & StringTable.StringTable.GetMessageText(774248) & Format(Now, StringTable.StringTable.GetMessageText(687582))
                             modSportal.Send_UpdateLeaveRequestStatus(Me, CInt(LeaveRequestSplitDateOriginal), StringTable.StringTable.GetMessageText(23586), "", PayGroupName, False, Cloud.Session.modSession.DisableChangesToDataOnServer)
                         End If
                     End If
