@@ -10,12 +10,13 @@ Public Class ReportTests
     Implements IDisposable
 
     ' The signed-in state the tests set is put back after each, for the other test classes.
-    Private ReadOnly _saved As Object() = {_comodFiles.Access, _comodFiles.GarviDex, _comodFiles.Colours}
+    Private ReadOnly _saved As Object() = {_comodFiles.Access, _comodFiles.GarviDex, _comodFiles.Colours, _comodFiles.StaffAPI}
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _comodFiles.Access = CType(_saved(0), clAccess)
         _comodFiles.GarviDex = CType(_saved(1), clGarviDexSettings)
         _comodFiles.Colours = CType(_saved(2), clColours)
+        _comodFiles.StaffAPI = CType(_saved(3), ObsaTo.Core.StaffList)
     End Sub
 
     <Fact>
@@ -223,6 +224,40 @@ Public Class ReportTests
         Finally
             report.Dispose()
         End Try
+    End Sub
+
+    ''' <summary>The staff export saves each save type in the form its file name's extension names: Excel in the .xlsx file, comma text in the .csv file.</summary>
+    <Fact>
+    Public Sub StaffExportSavesEachTypeInTheFormatOfItsExtension()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Using frm As New frmExportStaffToXL, t As New Timer With {.Interval = 100}
+            Dim grid = CType(Member(frm, "grdStaff"), C1.Win.C1FlexGrid.C1FlexGrid)
+            grid.Cols.Count = 2
+            grid.Rows.Count = 2
+            grid(0, 0) = "Name" : grid(0, 1) = "Code" : grid(1, 0) = "Ann" : grid(1, 1) = "E100"
+            ' The save dialog is sent to the folder with the name it offers; the message after it is closed.
+            AddHandler t.Tick, Sub()
+                                   For Each box In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                       Dim name = box.Controls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.Text.StartsWith("WelroDex_Staff_List"))
+                                       If name Is Nothing Then box.Close() : Continue For
+                                       name.Text = IO.Path.Combine(dir, name.Text)
+                                       box.AcceptButton.PerformClick()
+                                   Next
+                               End Sub
+            t.Start()
+            Try
+                For Each i In {0, 1}
+                    CType(Member(frm, "cmbSaveType"), ComboBox).SelectedIndex = i
+                    Member(frm, "ExportToExcel")
+                Next
+                Dim saved = IO.Directory.GetFiles(dir).ToDictionary(Function(x) IO.Path.GetExtension(x))
+                Assert.Equal("PK", IO.File.ReadAllText(saved(".xlsx")).Substring(0, 2))
+                Assert.Equal("Name,Code", IO.File.ReadAllLines(saved(".csv"))(0))
+            Finally
+                IO.Directory.Delete(dir, True)
+            End Try
+        End Using
     End Sub
 
 End Class

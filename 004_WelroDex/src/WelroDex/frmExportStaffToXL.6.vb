@@ -125,11 +125,11 @@ Partial Public Class frmExportStaffToXL
         ' An index outside 0 to 2 leaves the name without an extension.
         Select Case cmbSaveType.SelectedIndex
             Case 2
-                fileName &= ".pdf"
+                fileName &= ".txt"
             Case 1
-                fileName &= ".xlsx"
-            Case 0
                 fileName &= ".csv"
+            Case 0
+                fileName &= ".xlsx"
         End Select
 
         dlg.FileName = fileName
