@@ -226,6 +226,30 @@ Public Class ReportTests
         End Try
     End Sub
 
+    ''' <summary>The end-of-day editor: a split left without a department takes the first department of the member now chosen for the shift.</summary>
+    <Fact>
+    Public Sub EndOfDaySplitWithoutDepartmentTakesTheNewMembersFirstDepartment()
+        Cloud.Session.modSession.Username = "harbourcafe"
+        _comodFiles.StaffAPI = New ObsaTo.Core.StaffList
+        For Each m In {("1", "Kitchen"), ("2", "Bar")}
+            Dim member As New ObsaTo.Core.StaffListItem
+            GetType(ObsaTo.Core.StaffListItem).GetField("msCode", All).SetValue(member, m.Item1)
+            member.SiteInfo("harbourcafe").Departments.Add(m.Item2)
+            _comodFiles.StaffAPI.Items.Add(member)
+        Next
+        Dim form = CType(Activator.CreateInstance(GetType(frmEndOfDay_API_Faster), True), frmEndOfDay_API_Faster)
+        Try
+            Dim shift As New ObsaTo.Core.Timesheet.Shift With {.StaffCode = "1"}
+            Dim none = Date.MinValue
+            Member(form, "UpdateShiftObjFromForm", shift, "2", none.AddHours(9), none.AddHours(17), False, "", "",
+                   none, none, False, "", "", none, none, False, "", "", none, none, False, "", "", none, none, False, "", "")
+            Assert.Equal("2", shift.StaffCode)
+            Assert.Equal("Bar", shift.Splits(0).Department)
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>The staff export saves each save type in the form its file name's extension names: Excel in the .xlsx file, comma text in the .csv file.</summary>
     <Fact>
     Public Sub StaffExportSavesEachTypeInTheFormatOfItsExtension()

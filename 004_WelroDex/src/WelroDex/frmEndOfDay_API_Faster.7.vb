@@ -158,10 +158,9 @@ Partial Public Class frmEndOfDay_API_Faster
             split = New ObsaTo.Core.Timesheet.Split
             split.StartTime = tStart
             split.EndTime = tEnd
-            ' An empty department falls back to the staff member's first department. The lookup
-            ' reads shift.StaffCode before the next line overwrites it, so it uses the code the
-            ' shift held before this edit.
-            split.Department = If(sDepartment = "", Global.RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, shift.StaffCode), sDepartment)
+            ' An empty department falls back to the first department of the staff member chosen in
+            ' the picker.
+            split.Department = If(sDepartment = "", Global.RosterRules2.StaffRosterHelpers.GetFirstDepartmentName(Cloud.Session.modSession.Username, staffCode), sDepartment)
             split.Role = sRole
             shift.StaffCode = staffCode
             shift.Splits.Add(split)
