@@ -226,6 +226,19 @@ Public Class ReportTests
         End Try
     End Sub
 
+    ''' <summary>The hours form opened from pay data (no roster) rebuilds its list from that pay data at the end of a resize.</summary>
+    <Fact>
+    Public Sub HoursFormFromPayDataRefreshesAtTheEndOfAResize()
+        SignIn()
+        _comodFiles.LocOpts = New clLocOpts
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        _comodFiles.SiteSettings = New clSiteSettings
+        Using f As New frmHours(New List(Of String), New clPays, New clGroups.clPayGroup, True)
+            Member(f, "frmHours_ResizeEnd")
+            Assert.Equal("Staff Member", CType(Member(f, "lvwSummary"), ListView).Columns(0).Text)
+        End Using
+    End Sub
+
     ''' <summary>The end-of-day editor: a split left without a department takes the first department of the member now chosen for the shift.</summary>
     <Fact>
     Public Sub EndOfDaySplitWithoutDepartmentTakesTheNewMembersFirstDepartment()

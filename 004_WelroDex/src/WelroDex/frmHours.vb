@@ -307,7 +307,8 @@ Namespace WelroDex
 
         ''' <summary>
         ''' Rebuilds the list from a roster, with the same column layout as the pay overload. This
-        ''' is the overload that the radio, resize and check box handlers call.
+        ''' is the overload that the radio, resize and check box handlers call on a form opened
+        ''' with a roster.
         ''' </summary>
         Public Sub RefreshHours(ByVal mpayuse As clGroups.clPayGroup, ByVal mRoster As clRoster, ByVal msDepartmentFilter As List(Of String))
             chkIncludeWorkedHoursOnly.Visible = True
@@ -941,7 +942,7 @@ Namespace WelroDex
                 ' Switching raises CheckedChanged on both radio buttons. Only the newly checked
                 ' one refreshes, so each switch rebuilds the list once.
                 If radHours.Checked Then
-                    RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
                     _comodSerialise.ReadLocOpts(Me, "", "")
                     _comodFiles.LocOpts.Roster.LastSelectedViewtimesOnHoursTab = False
                     _comodSerialise.WriteLocOpts(Me)
@@ -952,7 +953,7 @@ Namespace WelroDex
         Private Sub radTimes_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radTimes.CheckedChanged
             If mblnInitialised Then
                 If radTimes.Checked Then
-                    RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
                     _comodSerialise.ReadLocOpts(Me, "", "")
                     _comodFiles.LocOpts.Roster.LastSelectedViewtimesOnHoursTab = True
                     _comodSerialise.WriteLocOpts(Me)
@@ -973,7 +974,7 @@ Namespace WelroDex
                     Exit Sub
 
                 Case Else
-                    RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
 
             End Select
 
@@ -987,7 +988,7 @@ Namespace WelroDex
             Select Case True
                 Case mblnInitialised = False
                 Case Else
-                    RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
             End Select
         End Sub
 
@@ -1004,7 +1005,7 @@ Namespace WelroDex
                     _comodFiles.LocOpts.Roster.IncludeNonWorkedHoursInPays = Not chkIncludeWorkedHoursOnly.Checked
                     _comodSerialise.WriteLocOpts(Me)
 
-                    RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
 
             End Select
         End Sub
