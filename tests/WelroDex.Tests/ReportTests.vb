@@ -239,6 +239,28 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The hours form refreshed from a v2 roster shows the department's rostered hours, as its other refreshes do: one 9 to 5 shift is 8.00.</summary>
+    <Fact>
+    Public Sub HoursFormFromAV2RosterShowsTheDepartmentsHours()
+        SignIn()
+        _comodFiles.LocOpts = New clLocOpts
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        _comodFiles.SiteSettings = New clSiteSettings
+        _comodFiles.StaffAPI = New ObsaTo.Core.StaffList
+        Cloud.Session.modSession.Username = "harbourcafe"
+        GetType(clStaff).Assembly.GetType("App.RosterHelpers").GetField("CurrentStaff").SetValue(Nothing, New clStaff)
+        Dim monday As New Date(2025, 3, 3)
+        Dim roster As New ObsaTo.Core.Roster(monday, monday.AddDays(13))
+        Dim shift As New ObsaTo.Core.Roster.Shift With {.StaffCode = "1"}
+        shift.Splits.Add(New ObsaTo.Core.Roster.Split With {.StartTime = monday.AddHours(9), .EndTime = monday.AddHours(17), .Department = "Bar"})
+        roster.Days(monday).Shifts.Add(shift)
+        Using f = CType(Activator.CreateInstance(GetType(frmHours), True), frmHours)
+            CType(Member(f, "chkIncludeWorkedHoursOnly"), CheckBox).Checked = True
+            f.RefreshHoursAPIv2_0(New ObsaTo.Core.PayGroup, roster, New List(Of String), "")
+            Assert.Equal("8.00", CType(Member(f, "lblDailyHours"), Label).Text)
+        End Using
+    End Sub
+
     ''' <summary>The end-of-day editor: a split left without a department takes the first department of the member now chosen for the shift.</summary>
     <Fact>
     Public Sub EndOfDaySplitWithoutDepartmentTakesTheNewMembersFirstDepartment()

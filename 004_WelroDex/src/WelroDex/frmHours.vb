@@ -652,7 +652,7 @@ Namespace WelroDex
                                                    _comodFiles.SiteSettings.Breaks.Use, _comodFiles.SiteSettings.Breaks.InsertWhenLongerThan, _comodFiles.SiteSettings.Breaks.InsertMinutes)
             End If
 
-            lblDailyHours.Text = Format(dMins, "0.00")
+            lblDailyHours.Text = Format(dMins / 60, "0.00")
             If lblDailyHours.Font.Size = 9 Then
                 With lblDailyHours
                     .Top += 5
