@@ -281,6 +281,23 @@ Public Class SettingsTests
         Assert.Same(q2, survey.SurveyQuestions.Single)
     End Sub
 
+    ''' <summary>At a location set up as the central payroll bureau, with no developer file, the payroll menu's tools hold one entry more than elsewhere (the window itself stops on hidden text in NewCombo, so its menu is built on a bare one).</summary>
+    <Fact>
+    Public Sub PayrollToolsHoldTheBureauEntryAtTheBureau()
+        _comodFiles.Access = LoggedIn(0, False)
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        Dim entries = Function(bureau As Boolean)
+                          _comodFiles.GarviDex = New clGarviDexSettings With {.CentralisedPayrollBureau = bureau, .ThisLocationIsPayrollBureau = bureau}
+                          Dim f = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(frmNewLookMain))
+                          GC.SuppressFinalize(f)
+                          Dim menu As New NewContextMenu
+                          GetType(frmNewLookMain).GetProperty("mnuSettings", All).SetValue(f, menu)
+                          Member(f, "BuildPayrollMenu", True)
+                          Return menu.MenuItems.Cast(Of MenuItem).Sum(Function(i) i.MenuItems.Count)
+                      End Function
+        Assert.Equal(entries(False) + 1, entries(True))
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>A right the logged-in user lacks at the session's site is refused; an admin has all; another site gives none.</summary>

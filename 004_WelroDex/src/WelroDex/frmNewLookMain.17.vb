@@ -113,7 +113,7 @@ Partial Public Class frmNewLookMain
             Try
                 bDevFile = Debugger.IsAttached AndAlso My.Computer.FileSystem.FileExists(Strings.Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, StringResources2.StringTable.GetMessageText(17466), -1, CompareMethod.Binary) - 28) & StringResources2.StringTable.GetMessageText(256132))
                 bDevFile = bDevFile OrElse My.Computer.FileSystem.FileExists(Strings.Left(My.Application.Info.DirectoryPath, InStrRev(My.Application.Info.DirectoryPath, StringResources2.StringTable.GetMessageText(17466), -1, CompareMethod.Binary) - 1) & StringResources2.StringTable.GetMessageText(256280))
-                bShowBureau = bDevFile OrElse (bDevFile AndAlso _comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
+                bShowBureau = bDevFile OrElse (_comodFiles.GarviDex.CentralisedPayrollBureau AndAlso _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
             Catch ex As Exception
             End Try
 
