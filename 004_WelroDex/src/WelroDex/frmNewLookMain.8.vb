@@ -128,12 +128,10 @@ Namespace WelroDex
                             ' SwitchSelectedDepartments runs.
                             _isDirty = True
 
-                            ' Only the first remembered department found in the list is ticked,
-                            ' because the loop stops at the first match.
+                            ' Every remembered department found in the list is ticked.
                             For q As Integer = 0 To GetItemCount(GetItems(GetOptionsCombo(Me))) - 1
                                 If _comodFiles.LocOpts.Time.LastSelectedEndOfDayDepartments.Contains(CStr(GetItemAt(DirectCast(GetOptionsCombo(Me), ComboBox).Items, q))) Then
                                     SetComboItemChecked(GetOptionsCombo(Me), q, True)
-                                    Exit For
                                 End If
                             Next
 
