@@ -261,6 +261,28 @@ Public Class PayrollExportTests
     End Sub
 
     ''' <summary>
+    ''' The employee-type mappings saved by frmMeridian (its grid filled on Shown, read back on OK)
+    ''' keep each four-digit type whole, and the final pay plan as its prefix.
+    ''' </summary>
+    <Fact>
+    Public Sub MeridianMappingsSavedByTheFormKeepEachEmployeeType()
+        Submitted(Path.GetTempPath, New Core.StaffList)
+        Dim gs As New clGlobalSettings
+        For Each t In {"0008", "0011", "FP"}
+            gs.Meridian.Add(New clGlobalSettings.clTranslate With {.EmployTypePrefix = t, .JobClassContains = "NURSE", .PayGroup = "Casual"})
+        Next
+        Using frm As New frmMeridian(False, modEnums.enmPayrollFormat.MICROPAY_MERIDIAN, gs)
+            ' Its designer gives the grid no columns, so it gets the three its handlers use: type and pay group lists, description text.
+            DirectCast(Field(frm, "grd"), uctGrid).usrAdvanced = "185" & vbTab & "Employee Type" & vbTab & "4" & vbTab & "0" & vbTab & "1" & vbLf & "185" & vbTab & "Description" & vbTab & "0" & vbTab & "0" & vbTab & "1" & vbLf & "185" & vbTab & "PayGroup" & vbTab & "4" & vbTab & "0" & vbTab & "1"
+            frm.Show()
+            Application.DoEvents()
+            Handle(frm, "Handle_OK_Click")
+        End Using
+
+        Assert.Equal({"0008", "0011", "FP"}, gs.Meridian.Select(Function(m) m.EmployTypePrefix).ToArray)
+    End Sub
+
+    ''' <summary>
     ''' As far as it runs here: opening the staff export lists the user's site, ticked, and
     ''' the fields to export, brings the form back on screen, and leaves Save off until a staff list
     ''' is loaded (loading reads each site's files from the vendor API; saving goes through a save dialog).

@@ -200,9 +200,9 @@ Public Class frmMeridian
 
             Dim Translate As New clGlobalSettings.clTranslate
 
-            ' Only the first two characters of the chosen type are stored, so "FP - Final Pay
-            ' Plan" is saved as "FP".
-            Translate.EmployTypePrefix = CStr(grd.usrCells(0, GridRow).Value.Substring(0, 2))
+            ' The chosen type is stored up to its first space, so "FP - Final Pay Plan" is saved
+            ' as "FP" and "0008" as "0008".
+            Translate.EmployTypePrefix = CStr(grd.usrCells(0, GridRow).Value.Split(" "c)(0))
 
             Translate.JobClassContains = CStr(grd.usrCells(1, GridRow).Value)
 
