@@ -283,6 +283,49 @@ Public Class PayrollExportTests
     End Sub
 
     ''' <summary>
+    ''' The multi-site timesheet report (GetTimeSheets) reads each submitted timesheet that the
+    ''' site's timesheet list names in the period, also for a week with no roster.
+    ''' </summary>
+    <Fact>
+    Public Sub MultiSiteTimesheetsReadTheSubmittedTimesheetOfAWeekWithNoRoster()
+        WithApi(Sub(api)
+                    Dim staff As New Core.StaffList
+                    staff.Items.Add(Person("1", "E100"))
+                    Submitted(Path.GetTempPath, staff)
+                    ' The site's list names the week's submitted timesheet, which holds Monday's 7.5 hours.
+                    Dim item As New Core.TimesheetListItem
+                    For Each f In {"mtStartDate", "mtEndDate", "IsSubmitted"}
+                        GetType(Core.TimesheetListItem).GetField(f, All).SetValue(item, If(f = "IsSubmitted", CObj(True), If(f = "mtStartDate", Monday, Monday.AddDays(6))))
+                    Next
+                    Dim lists As New Core.Lists
+                    lists.Timesheets.Add(item)
+                    Dim ts As New Core.Timesheet(Monday, Monday.AddDays(6)) With {.PayGroups = PayGroups().Current}
+                    ts.Staff.Add(staff.Items(0))
+                    Dim sh As New Core.Timesheet.Shift With {.StaffCode = "1"}
+                    sh.Splits.Add(New Core.Timesheet.Split With {.StartTime = Monday.AddHours(8), .EndTime = Monday.AddHours(15.5)})
+                    ts.Days(Monday).Shifts.Add(sh)
+                    Dim site = Path.Combine(ApiData, "harbourcafe")
+                    Directory.CreateDirectory(Path.Combine(site, "Lists.Timesheets"))
+                    File.WriteAllText(Path.Combine(site, "Lists.Timesheets", "_.json"), Core.JSONSerialise(lists))
+                    Directory.CreateDirectory(Path.Combine(site, "Timesheets"))
+                    File.WriteAllText(Path.Combine(site, "Timesheets", "StartDate~3D2025-03-03.json"), Core.JSONSerialise(ts))
+                    _comodMain.BridaToAPIv2_0 = api
+                    Try
+                        Using frm As New frmMultiSiteTimeSheets
+                            DirectCast(Field(frm, "dtpStartDate"), DateTimePicker).Value = Monday
+                            DirectCast(Field(frm, "dtpEndDate"), DateTimePicker).Value = Monday.AddDays(6)
+                            frm.GetTimeSheets("harbourcafe", Nothing, staff, _comodFiles.GarviDex)
+
+                            Dim sheets = DirectCast(Field(frm, "_submissionsByKey"), SortedList(Of String, List(Of clSubmitted)))("harbourcafe")
+                            Assert.Equal(450, sheets.Single.Rows.Single.Days(0).TotalMinutes)
+                        End Using
+                    Finally
+                        _comodMain.BridaToAPIv2_0 = Nothing
+                    End Try
+                End Sub)
+    End Sub
+
+    ''' <summary>
     ''' As far as it runs here: opening the staff export lists the user's site, ticked, and
     ''' the fields to export, brings the form back on screen, and leaves Save off until a staff list
     ''' is loaded (loading reads each site's files from the vendor API; saving goes through a save dialog).

@@ -108,6 +108,10 @@ Partial Public Class frmMultiSiteTimeSheets
         pStartDate = CDate(Format(dtpStartDate.Value, "dd MMMM yyyy"))
         pEndDate = CDate(Format(dtpEndDate.Value, "dd MMMM yyyy"))
         Timesheets = New List(Of String)
+        For Each tsStart As Date In _comodMain.GetTimesheetFileDates(Nothing, True).Keys
+            Timesheets.Add(Format(tsStart, Global.StringTable.StringTable.GetMessageText(12760)))
+        Next
+        reportDates.Clear()
 
         For i = 0 To Timesheets.Count - 1
             ' Text before the first dot is read as a date; names that are not dates are skipped.

@@ -261,6 +261,9 @@ Partial Public Class frmMultiSiteTimeSheets
 
         localclocks = New List(Of String)
         localclocks.Clear()
+        For Each tsStart As Date In _comodMain.GetTimesheetFileDates(Nothing, True).Keys
+            localclocks.Add(Format(tsStart, StringTable.StringTable.GetMessageText(12760)))
+        Next
 
         For f2Idx As Integer = 0 To localclocks.Count - 1
             rsd = localclocks(f2Idx).Split("."c)(0)
@@ -273,7 +276,7 @@ Partial Public Class frmMultiSiteTimeSheets
         Next
 
         ' RFCDates still holds the clock file dates from the pass above, so submitted timesheets
-        ' are read for those dates.
+        ' are read for those dates as well as their own.
         For sIdx As Integer = 0 To RFCDates.Count - 1
             clockdate = CDate(RFCDates(sIdx))
             submittedTimes = New clSubmitted
