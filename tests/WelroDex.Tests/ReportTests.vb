@@ -226,9 +226,9 @@ Public Class ReportTests
         End Try
     End Sub
 
-    ''' <summary>The hours form opened from pay data (no roster) rebuilds its list from that pay data at the end of a resize.</summary>
+    ''' <summary>The hours form: opened from pay data (no roster), it rebuilds its list from that pay data at the end of a resize; refreshed from a v2 roster, it shows the department's rostered hours, as its other refreshes do: one 9 to 5 shift is 8.00.</summary>
     <Fact>
-    Public Sub HoursFormFromPayDataRefreshesAtTheEndOfAResize()
+    Public Sub HoursFormRefreshesFromPayDataAndShowsAV2RostersHours()
         SignIn()
         _comodFiles.LocOpts = New clLocOpts
         _comodFiles.GlobalSettings = New clGlobalSettings
@@ -237,15 +237,7 @@ Public Class ReportTests
             Member(f, "frmHours_ResizeEnd")
             Assert.Equal("Staff Member", CType(Member(f, "lvwSummary"), ListView).Columns(0).Text)
         End Using
-    End Sub
 
-    ''' <summary>The hours form refreshed from a v2 roster shows the department's rostered hours, as its other refreshes do: one 9 to 5 shift is 8.00.</summary>
-    <Fact>
-    Public Sub HoursFormFromAV2RosterShowsTheDepartmentsHours()
-        SignIn()
-        _comodFiles.LocOpts = New clLocOpts
-        _comodFiles.GlobalSettings = New clGlobalSettings
-        _comodFiles.SiteSettings = New clSiteSettings
         _comodFiles.StaffAPI = New ObsaTo.Core.StaffList
         Cloud.Session.modSession.Username = "harbourcafe"
         GetType(clStaff).Assembly.GetType("App.RosterHelpers").GetField("CurrentStaff").SetValue(Nothing, New clStaff)
