@@ -310,6 +310,8 @@ Public Class PayrollExportTests
                     Directory.CreateDirectory(Path.Combine(site, "Timesheets"))
                     File.WriteAllText(Path.Combine(site, "Timesheets", "StartDate~3D2025-03-03.json"), Core.JSONSerialise(ts))
                     _comodMain.BridaToAPIv2_0 = api
+                    ' Reading the departments then writes no user settings, whose file name is hidden text.
+                    _comodFiles.AppCredentials = Nothing
                     Try
                         Using frm As New frmMultiSiteTimeSheets
                             DirectCast(Field(frm, "dtpStartDate"), DateTimePicker).Value = Monday
