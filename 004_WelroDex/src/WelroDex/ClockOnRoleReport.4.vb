@@ -428,9 +428,7 @@ Namespace WelroDex
                 startDate = CDate(Format(GetPickerDate(GetStartDatePicker(Me)), StringTable.StringTable.GetMessageText(17108)))
                 endDate = ParseDate(FormatValue(GetPickerDate(GetEndDatePicker(Me)), GetResourceText(17108)))
                 fileList = New List(Of String)
-                For Each timesheetStart As Date In _comodMain.GetTimesheetFileDates(Nothing, False).Keys
-                    fileList.Add(CStr(FormatValue(timesheetStart, GetResourceText(12760))))
-                Next
+                fileList.AddRange(_comodMain.GetTimesheetFileList(False))
                 ClearStringList(periodDates)
                 For listIndex = 0 To GetListCount(fileList) - 1
                     listDate = CStr(CType(SplitText(fileList(listIndex), New Char() {"."c}), Object())(0))

@@ -313,6 +313,22 @@ Partial Public Module _comodMain
 
     End Function
 
+    ''' <summary>
+    ''' The start dates of the site's timesheets, newest first, in the text form that the reports'
+    ''' timesheet passes read as file names (the date before the first dot).
+    ''' </summary>
+    Public Function GetTimesheetFileList(ByVal SubmittedTimesheetsOnly As Boolean) As List(Of String)
+
+        Dim FileList As New List(Of String)
+
+        For Each TimesheetStart As Date In GetTimesheetFileDates(Nothing, SubmittedTimesheetsOnly).Keys
+            FileList.Add(Format(TimesheetStart, StringTable.StringTable.GetMessageText(12760)))
+        Next
+
+        Return FileList
+
+    End Function
+
     Public Function GetClockInfoForDay(ByVal SiteName As String, ByVal Staff As clStaff, ByVal DateOfDay As Date, ByVal OnlyReadClockTimesFromThisLocation As Boolean) As clClockTimes.clDay
 
         Dim ClockTimes As New ObsaTo.Core.ClockTimes

@@ -123,9 +123,7 @@ Partial Public Class frmJobsByRole
         dtPeriodStart = dtpStartDate.Value.Date
         dtPeriodEnd = dtpEndDate.Value.Date
         mStShts = New List(Of String)
-        For Each tsStart As Date In _comodMain.GetTimesheetFileDates(Nothing, True).Keys
-            mStShts.Add(Format(tsStart, StringTable.StringTable.GetMessageText(12760)))
-        Next
+        mStShts.AddRange(_comodMain.GetTimesheetFileList(True))
         shts.Clear()
 
         For iCount = 0 To mStShts.Count - 1

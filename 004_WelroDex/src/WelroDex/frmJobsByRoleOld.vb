@@ -283,9 +283,7 @@ Partial Public Class frmJobsByRole
         dtStart = CDate(Format(GetDatePickerValue(dtpStartDate), StringTable.StringTable.GetMessageText(17108)))
         dtEnd = CDate(Format(GetDatePickerValue(dtpEndDate), StringTable.StringTable.GetMessageText(17108)))
         LS = New List(Of String)
-        For Each tsStart As Date In _comodMain.GetTimesheetFileDates(Nothing, True).Keys
-            LS.Add(Format(tsStart, StringTable.StringTable.GetMessageText(12760)))
-        Next
+        LS.AddRange(_comodMain.GetTimesheetFileList(True))
         ClearStringList(DateKeysWithData)
 
         For f = 0 To LS.Count - 1

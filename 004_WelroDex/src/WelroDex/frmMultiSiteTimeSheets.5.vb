@@ -108,9 +108,7 @@ Partial Public Class frmMultiSiteTimeSheets
         pStartDate = CDate(Format(dtpStartDate.Value, "dd MMMM yyyy"))
         pEndDate = CDate(Format(dtpEndDate.Value, "dd MMMM yyyy"))
         Timesheets = New List(Of String)
-        For Each tsStart As Date In _comodMain.GetTimesheetFileDates(Nothing, False).Keys
-            Timesheets.Add(Format(tsStart, Global.StringTable.StringTable.GetMessageText(12760)))
-        Next
+        Timesheets.AddRange(_comodMain.GetTimesheetFileList(False))
         reportDates.Clear()
 
         For i = 0 To Timesheets.Count - 1

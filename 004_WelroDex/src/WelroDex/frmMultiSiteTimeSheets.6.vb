@@ -261,9 +261,7 @@ Partial Public Class frmMultiSiteTimeSheets
 
         localclocks = New List(Of String)
         localclocks.Clear()
-        For Each tsStart As Date In _comodMain.GetTimesheetFileDates(Nothing, True).Keys
-            localclocks.Add(Format(tsStart, StringTable.StringTable.GetMessageText(12760)))
-        Next
+        localclocks.AddRange(_comodMain.GetTimesheetFileList(True))
 
         For f2Idx As Integer = 0 To localclocks.Count - 1
             rsd = localclocks(f2Idx).Split("."c)(0)
