@@ -937,12 +937,19 @@ Namespace WelroDex
             AddDurationInHoursMinutes(lvi, firstweek + secondweek)
         End Sub
 
+        ''' <summary>
+        ''' Rebuilds the list from what the form was opened with: its pay data, else its roster.
+        ''' </summary>
+        Private Sub RefreshHeldData()
+            If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
+        End Sub
+
         Private Sub radHours_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radHours.CheckedChanged
             If mblnInitialised Then
                 ' Switching raises CheckedChanged on both radio buttons. Only the newly checked
                 ' one refreshes, so each switch rebuilds the list once.
                 If radHours.Checked Then
-                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    RefreshHeldData()
                     _comodSerialise.ReadLocOpts(Me, "", "")
                     _comodFiles.LocOpts.Roster.LastSelectedViewtimesOnHoursTab = False
                     _comodSerialise.WriteLocOpts(Me)
@@ -953,7 +960,7 @@ Namespace WelroDex
         Private Sub radTimes_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radTimes.CheckedChanged
             If mblnInitialised Then
                 If radTimes.Checked Then
-                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    RefreshHeldData()
                     _comodSerialise.ReadLocOpts(Me, "", "")
                     _comodFiles.LocOpts.Roster.LastSelectedViewtimesOnHoursTab = True
                     _comodSerialise.WriteLocOpts(Me)
@@ -974,7 +981,7 @@ Namespace WelroDex
                     Exit Sub
 
                 Case Else
-                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    RefreshHeldData()
 
             End Select
 
@@ -988,7 +995,7 @@ Namespace WelroDex
             Select Case True
                 Case mblnInitialised = False
                 Case Else
-                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    RefreshHeldData()
             End Select
         End Sub
 
@@ -1005,7 +1012,7 @@ Namespace WelroDex
                     _comodFiles.LocOpts.Roster.IncludeNonWorkedHoursInPays = Not chkIncludeWorkedHoursOnly.Checked
                     _comodSerialise.WriteLocOpts(Me)
 
-                    If maPays IsNot Nothing Then RefreshHours(App.RosterHelpers.CurrentUsername, mPGp, maPays, dsDepartmentFilter) Else RefreshHours(mPGp, mRos, dsDepartmentFilter)
+                    RefreshHeldData()
 
             End Select
         End Sub
