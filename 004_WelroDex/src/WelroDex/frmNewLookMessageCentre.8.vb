@@ -20,7 +20,6 @@ Partial Public Class frmNewLookMessageCentre
     ''' </summary>
     Public Sub SaveSportalNotes()
         Dim departments As List(Of String)
-        Dim staffDepartments As List(Of String)
         Dim staffCodes As List(Of String)
         Dim selectedStaff As List(Of String)
         Dim sql As String
@@ -52,7 +51,6 @@ Partial Public Class frmNewLookMessageCentre
         End If
 
         departments = New List(Of String)
-        staffDepartments = New List(Of String)
         staffCodes = New List(Of String)
         selectedStaff = New List(Of String)
 
@@ -60,9 +58,8 @@ Partial Public Class frmNewLookMessageCentre
             For Each row As C1.Win.C1FlexGrid.Row In GridRowHelper.FindRowsWithColumnFlag(nlGrdStaff, StringTable.StringTable.GetMessageText(320574), True)
                 staffCode = CStr(row(StringTable.StringTable.GetMessageText(537026)))
                 rowDepartment = CStr(row(StringTable.StringTable.GetMessageText(101256)))
-                staffDepartments.Add(rowDepartment)
                 staffCodes.Add(staffCode)
-                ' Every flagged row adds to staffDepartments and staffCodes, duplicates included.
+                ' Every flagged row adds to staffCodes, duplicates included.
                 ' selectedStaff keeps each code once, and only when its department is in
                 ' _departmentList.
                 If _departmentList.Contains(rowDepartment) Then
