@@ -611,20 +611,19 @@ Public Module modRosterPublishing
                     Dim PubRoster2 As ObsaTo.Core.Roster = Nothing
                     Dim OldRosterDepts As ObsaTo.Core.APIUnorderedUniqueList(Of String)
                     Dim NewPubDeptList As New ObsaTo.Core.APIUnorderedUniqueList(Of String)
-                    ' NewPubDeptList is filled only when an earlier published copy can be read.
-                    ' When no copy is read, PublishedDepts is written as an empty list, and even
-                    ' PublishedDepartments is left out.
+                    ' The new departments go in first, then any earlier published department
+                    ' not already listed. The list never holds duplicates.
+                    For i As Integer = 0 To PublishedDepartments.Count - 1
+                        If Not NewPubDeptList.Contains(PublishedDepartments(i)) Then
+                            NewPubDeptList.Add(PublishedDepartments(i))
+                        End If
+                    Next
+
+                    ' The earlier published departments are added only when an earlier published
+                    ' copy can be read.
                     If RosterUtilsv2_0.modAPIRosterv2_0.ReadPublishedCopy(Nothing, Cloud.Session.modSession.Username, CurrentStart, CurrentEnd, PubRoster2, True, False) Then
                         'incorporate any depts already flagged as published
                         OldRosterDepts = PubRoster2.PublishedDepts
-                        ' The new departments go in first, then any earlier published department
-                        ' not already listed. The list never holds duplicates.
-                        For i As Integer = 0 To PublishedDepartments.Count - 1
-                            If Not NewPubDeptList.Contains(PublishedDepartments(i)) Then
-                                NewPubDeptList.Add(PublishedDepartments(i))
-                            End If
-                        Next
-
                         For j As Integer = 0 To OldRosterDepts.Count - 1
                             If Not NewPubDeptList.Contains(OldRosterDepts(j)) Then
                                 NewPubDeptList.Add(OldRosterDepts(j))
