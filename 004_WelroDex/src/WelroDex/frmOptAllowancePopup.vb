@@ -615,7 +615,7 @@ Public Class frmOptAllowancePopup
         tgtopt = CType(CallByName(Sender, StringTable.StringTable.GetMessageText(29394), CallType.Get), OptAllowance).Grouping
 
 
-        If tgtopt <> "" And chked Then
+        If tgtopt <> "" And tgtopt <> StringTable.StringTable.GetMessageText(703020) And chked Then
 
             For Each cpnl In GroupControls(tgtopt)
 
