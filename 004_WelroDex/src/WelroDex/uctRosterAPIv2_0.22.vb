@@ -160,9 +160,9 @@ Partial Friend Class uctRosterAPIv2_0
 						Dim iExistingShift As Integer = FindStaffShiftIndex(mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())), sStaffCode)
 
 						' If the first chosen employee already has a shift that day, the clicked
-						' shift is removed instead of being duplicated.
+						' shift is removed instead of being duplicated, unless it is already theirs.
 						If iStaff = 0 Then
-							If iExistingShift = -1 Then
+							If iExistingShift = -1 OrElse sStaffCode = ssPrevStaffCodeOnThisShift Then
 								mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).Shifts(CInt(ctlRosterStrip.Tag)).StaffCode = sStaffCode
 							Else
 								RemoveShiftAt(mRoster.Days(App.RosterHelpers.RosterDate.AddDays(GetCurrentDayIndex())).Shifts, CInt(ctlRosterStrip.Tag))
@@ -188,7 +188,7 @@ Partial Friend Class uctRosterAPIv2_0
 					RecalcScrollMax()
 					vscRoster.Value += If(asAlreadySelectedStaff.Count - 1 > vscRoster.Maximum, 1, asAlreadySelectedStaff.Count - 1)
 
-					If mJustSelectedStaffCodes.Contains(ssPrevStaffCodeOnThisShift) Then
+					If ssPrevStaffCodeOnThisShift <> asAlreadySelectedStaff(0) AndAlso mJustSelectedStaffCodes.Contains(ssPrevStaffCodeOnThisShift) Then
 						mJustSelectedStaffCodes.Remove(ssPrevStaffCodeOnThisShift)
 						miFilteredRowCount -= 1
 					End If
