@@ -228,4 +228,39 @@ Public Class SalesMessagesTests
         End Try
     End Sub
 
+    ''' <summary>The audit row sent to the portal marks the version as test mode only when the program runs in test mode.</summary>
+    <Fact>
+    Public Sub AuditRowIsMarkedTestModeOnlyInTestMode()
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Using portal As New Net.HttpListener
+            portal.Prefixes.Add("http://127.0.0.1:" & port & "/")
+            portal.Start()
+            _comodFiles.GarviDex = New clGarviDexSettings With {.PortalURL = "portal"}
+            _comodFiles.AppCredentials = New clLocation
+            _comodFiles.LocOpts = New clLocOpts
+            _comodFiles.Access = New clAccess
+            Cloud.Session.modSession.Username = Site
+            modSportal.WhichSportalServer = "http://127.0.0.1:" & port
+            For Each testing In {False, True}
+                _comodMain.gbTestingMode = testing
+                Dim body = Task.Run(Function()
+                                        Dim c = portal.GetContext
+                                        Dim text = New IO.StreamReader(c.Request.InputStream).ReadToEnd
+                                        c.Response.Close()
+                                        Return text
+                                    End Function)
+                Try
+                    modSportal.Send_BridaToAudit(Site, "manager", "WelroDex", "Save", "Roster")
+                Finally
+                    _comodMain.gbTestingMode = False
+                End Try
+                Assert.True(body.Wait(60000), "nothing reached the portal")
+                Assert.Equal(testing, body.Result.Contains("(TestMode)"))
+            Next
+        End Using
+    End Sub
+
 End Class

@@ -101,7 +101,7 @@ Partial Public Module modSportal
                 sVersion = My.Application.Info.AssemblyName
                 ' Gives text such as "AppName v1.2.3b4", where the numbers are the Major, Minor,
                 ' Build and Revision parts.
-                sVersion = My.Application.Info.AssemblyName & " v" & CStr(My.Application.Info.Version.Major) & "." & CStr(My.Application.Info.Version.Minor) & "." & CStr(My.Application.Info.Version.Build) & "b" & CStr(My.Application.Info.Version.Revision) & If(Environment.Is64BitOperatingSystem, " (TestMode)", "")
+                sVersion = My.Application.Info.AssemblyName & " v" & CStr(My.Application.Info.Version.Major) & "." & CStr(My.Application.Info.Version.Minor) & "." & CStr(My.Application.Info.Version.Build) & "b" & CStr(My.Application.Info.Version.Revision) & If(_comodMain.gbTestingMode, " (TestMode)", "")
                 sInfo = sInfo & " | " & sVersion
             Catch ex As Exception
                 sInfo = sInfo & " | "
