@@ -218,9 +218,9 @@ Public Class ucSurveyAnswerPanel
             For Each ctl As Object In pnlMultiChoice.Controls
                 If TypeOf (ctl) Is CheckBox Then
                     If CType(ctl, CheckBox).Checked = True Then
-                        ' Checked options are joined with no separator, so ticking "Yes" and "No"
-                        ' gives "YesNo".
-                        rv = rv & (ctl.Text & "")
+                        ' Checked options are joined with a spaced middle dot, as
+                        ' SurveyAnswers.AddAnswer joins them: ticking "Yes" and "No" gives "Yes · No".
+                        rv = rv & If(rv = "", "", " " & ChrW(&HB7) & " ") & (ctl.Text & "")
                     End If
                 End If
             Next
