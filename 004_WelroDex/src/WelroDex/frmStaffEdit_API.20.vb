@@ -46,7 +46,8 @@ Partial Public Class frmStaffEdit_API
 
 		aDialog.SelectedPath = My.Computer.FileSystem.SpecialDirectories.Desktop
 
-		' Nothing happens unless at least one document is checked.
+		' Checked documents are saved to a chosen folder; with none checked, the one selected document
+		' is saved to the desktop. Each saved document is then opened.
 		If (lvwDocuments.CheckedItems.Count > 0) Then
 			If (aDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
 				For aCount = 0 To lvwDocuments.CheckedItems.Count - 1
@@ -74,24 +75,24 @@ Partial Public Class frmStaffEdit_API
 						MessageDialogs.MessageBoxCompat.ShowMessage(Me, aMsg, MsgBoxStyle.OkOnly, Nothing)
 					End If
 				Next
-			ElseIf (lvwDocuments.SelectedItems.Count = 1) Then
-				aSelDetails = CType(lvwDocuments.SelectedItems(0).Tag, ObsaTo.Core.FlareDocumentDetails)
-				aSaveTo = GetDocumentSavePath(aDialog.SelectedPath, aSelDetails.fileName)
-				If (aSaveTo Is Nothing) Then
-					MessageDialogs.MessageBoxCompat.ShowMessage(Me, "The document file name is not valid.", MsgBoxStyle.OkOnly, Nothing)
-					Exit Sub
-				End If
-				aMsgSaveFail = ""
-				aOK = False
-				aSaveContentType = ""
+			End If
+		ElseIf (lvwDocuments.SelectedItems.Count = 1) Then
+			aSelDetails = CType(lvwDocuments.SelectedItems(0).Tag, ObsaTo.Core.FlareDocumentDetails)
+			aSaveTo = GetDocumentSavePath(aDialog.SelectedPath, aSelDetails.fileName)
+			If (aSaveTo Is Nothing) Then
+				MessageDialogs.MessageBoxCompat.ShowMessage(Me, "The document file name is not valid.", MsgBoxStyle.OkOnly, Nothing)
+				Exit Sub
+			End If
+			aMsgSaveFail = ""
+			aOK = False
+			aSaveContentType = ""
 
-				If (_comodMain.BridaToAPIv2_0.DownloadFlareDocument(
-					_comodMain.UseFlareSandbox, _siteKey, mOrig.SiteInfo(_siteKey).FlareId,
-					aSelDetails.documentId, aSaveTo, aOK, aSaveContentType, aMsgSaveFail)) Then
-					Process.Start(aSaveTo)
-				Else
-					MessageDialogs.MessageBoxCompat.ShowMessage(Me, aMsgSaveFail, MsgBoxStyle.OkOnly, Nothing)
-				End If
+			If (_comodMain.BridaToAPIv2_0.DownloadFlareDocument(
+				_comodMain.UseFlareSandbox, _siteKey, mOrig.SiteInfo(_siteKey).FlareId,
+				aSelDetails.documentId, aSaveTo, aOK, aSaveContentType, aMsgSaveFail)) Then
+				Process.Start(aSaveTo)
+			Else
+				MessageDialogs.MessageBoxCompat.ShowMessage(Me, aMsgSaveFail, MsgBoxStyle.OkOnly, Nothing)
 			End If
 		End If
 	End Sub
