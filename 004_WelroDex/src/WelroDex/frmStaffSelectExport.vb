@@ -243,11 +243,11 @@ Public Class frmStaffSelectExport
 
                 FL_Index = StaffUtilsv2_0.modAPIStaffv2_0.IndexOf(StaffToChange, CStr(lvwStaff.CheckedItems.Item(i).Tag), False)
                 If FL_Index <> -1 Then
-                    Found = True
                     APICall = False
                     FlareId = ""
 
                     If _comodMain.BridaToAPIv2_0.GetFlareOnboardingDetails(_comodMain.UseFlareSandbox, SiteCode, StaffToChange.Items(FL_Index).SiteInfo(SiteCode).FlareId, APICall, FlareId, FlareEmployeeContactDetails, FlareBankAccounts, FlareEmployeeTaxDetails, FlareEmployeeSuperDetails, APIRet) Then
+                        Found = True
                         ' A start date counts only when it is both Set and a valid date. StartDate
                         ' is read either way but is passed on only when hasStartDate is True.
                         hasStartDate = StaffToChange.Items(FL_Index).StartDate.Set AndAlso IsDate(StaffToChange.Items(FL_Index).StartDate.Value)
