@@ -53,7 +53,7 @@ Partial Public Class frmOnboardingConfig
 
     Public Sub cmbSuperFunds_SelectionIndexChanged(Sender As Object, e As EventArgs)
         Try
-            Dim fnd As Staff_OnBoarding.clSuperFundInfo = FindSuperFund(cmbSuperFunds.Text)
+            Dim fnd As Staff_OnBoarding.clSuperFundInfo = _superFundList.Find(Function(f) f.ProductName = cmbSuperFunds.Text)
 
             ' When no fund matches, the previous suggestion stays in the box.
             If fnd IsNot Nothing Then
