@@ -311,4 +311,22 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The report's column menu: rebuilding the Unhide menu leaves the Hide menu's entries for the hidden columns in place.</summary>
+    <Fact>
+    Public Sub HideMenuKeepsItsEntriesWhenTheUnhideMenuIsRebuilt()
+        Dim report As New HoursReport
+        Try
+            Dim actions = CType(Member(report, "GridActions"), clGRidActions)
+            actions.addColumn("Employee", False)
+            Dim hide = CType(Member(report, "HideToolStripMenuItem"), ToolStripMenuItem)
+            report.AddColToMenu(hide, actions.HiddenColumns)
+            Dim entries = hide.DropDownItems.Count
+            report.AddColToMenu(CType(Member(report, "UnhideToolStripMenuItem"), ToolStripMenuItem), actions.HiddenColumns)
+            Assert.True(entries > 0)
+            Assert.Equal(entries, hide.DropDownItems.Count)
+        Finally
+            report.Dispose()
+        End Try
+    End Sub
+
 End Class

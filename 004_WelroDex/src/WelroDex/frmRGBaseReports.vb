@@ -58,9 +58,10 @@ Partial Class frmRGBaseReport
             With MenuToDo
                 'rebuild the sub menus from scratch as columns could have been added or removed
                 .DropDownItems.Clear()
-                If PairedMenu IsNot Nothing Then
+                If PairedMenu Is UnhideToolStripMenuItem Then
                     ' The Hide loop also fills the Unhide menu, so clearing the paired menu here
-                    ' keeps its entries from doubling on every rebuild.
+                    ' keeps its entries from doubling on every rebuild. An Unhide rebuild leaves
+                    ' the Hide menu as it is, since only the Hide loop fills that menu.
                     PairedMenu.DropDownItems.Clear()
                 End If
                 ' The Unhide menu gets no header item, so it lists only the hidden columns that
