@@ -41,7 +41,7 @@ Partial Public Class frmRGMultiSiteTimeSheet
       row = SelectedRowCollection(0)
       row.Item("Rtype") = Rtype
       If ColumnHeadings2.Contains(ColumnName) Then
-        row.Item(ColumnName) = ""
+        If IsDBNull(row.Item(ColumnName)) Then row.Item(ColumnName) = ""
       Else
         If ReportTable.Columns.Contains(ColumnH) Then
           If IsDBNull(row.Item(ColumnH)) Then row.Item(ColumnH) = 0
