@@ -127,13 +127,14 @@ Partial Public Class frmRGSalesAndWages
     '==============================================================================
     Public Sub SiteGridChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         ' With more than one site, pay periods cannot be chosen and only a date range is offered.
-        ' With one site or none, the site list is handed over so periods can be listed for it.
+        ' With one site or none, the site list is handed over so periods can be listed for it,
+        ' except at a payroll bureau in a centralised setup, which picks dates only (LoadSteps).
         If _siteListSelection(False) > 1 Then
             _dateRangeSelection.ShowPeriodSel = False
             _dateRangeSelection.ShowDateSel = True
         Else
             _dateRangeSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
-            _dateRangeSelection.ShowPeriodSel = True
+            _dateRangeSelection.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
         End If
     End Sub
     '==============================================================================

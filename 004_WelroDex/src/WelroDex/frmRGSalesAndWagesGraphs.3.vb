@@ -151,12 +151,13 @@ Partial Public Class frmRGSalesAndWagesGraphs
 #Region "Private Functions"
     Public Sub SiteGridChanged(ByVal sender As Object, e As EventArgs)
         ' More than one site turns pay periods off and leaves date selection only. A single site
-        ' keeps pay periods and passes that site's list so its periods can be offered.
+        ' keeps pay periods, unless this is a payroll bureau in a centralised setup (dates only,
+        ' as in LoadSteps), and passes that site's list so its periods can be offered.
         If _siteSelection(False) > 1 Then
             _dateRangeSelection.ShowPeriodSel = False
             _dateRangeSelection.ShowDateSel = True
         Else
-            _dateRangeSelection.ShowPeriodSel = True
+            _dateRangeSelection.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
             _dateRangeSelection.SiteList = _siteSelection.SelectedSitesGarviDexList
         End If
     End Sub
