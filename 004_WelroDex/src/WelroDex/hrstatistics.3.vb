@@ -68,10 +68,10 @@ Partial Public Class hrstatistics
                 If CBool(masterGrid(row, 0)) Then
 
                     If Not String.IsNullOrEmpty(CStr(masterGrid(row, 2))) Then
-                        ' Column 2 holds a "|"-separated value, and the part after the first "|"
-                        ' is the site; a value with no "|" throws into the outer Catch and ends
-                        ' the load.
-                        sSite = masterGrid(row, 2).ToString.Split("|"c)(1)
+                        ' Column 2 holds the server and username joined by "(" (LoadSiteList), and
+                        ' the part after the first "(" is the site; a value with no "(" throws into
+                        ' the outer Catch and ends the load.
+                        sSite = masterGrid(row, 2).ToString.Split("("c)(1)
                         sGroup = CStr(masterGrid(row, 1))
                     Else
                         sSite = ""
