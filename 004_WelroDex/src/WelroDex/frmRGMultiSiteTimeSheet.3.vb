@@ -223,10 +223,11 @@ Partial Public Class frmRGMultiSiteTimeSheet
 
     Public Sub SiteGridChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        ' Period selection is offered for zero or one site; several sites allow only a date range.
+        ' Period selection is offered for zero or one site, except at a payroll bureau in a centralised
+        ' setup, which picks dates only (LoadSteps); several sites allow only a date range.
         If SiteListSelection(False) <= 1 Then
             DateRangeOrPeriodSelection.SiteList = SiteListSelection.SelectedSitesGarviDexList
-            DateRangeOrPeriodSelection.ShowPeriodSel = True
+            DateRangeOrPeriodSelection.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
         Else
             DateRangeOrPeriodSelection.ShowPeriodSel = False
             DateRangeOrPeriodSelection.ShowDateSel = True

@@ -107,13 +107,14 @@ Partial Public Class frmRGRosterPrint
     End Function
 
     Public Sub SiteGridChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' With more than one site the period picker is hidden and only the date range can be used.
+        ' With more than one site the period picker is hidden and only the date range can be used,
+        ' as always at a payroll bureau in a centralised setup (LoadSteps).
         If _siteListSelection.GridSiteManager.RowsInList > 1 Then
             _dateRangeSelection.ShowPeriodSel = False
             _dateRangeSelection.ShowDateSel = True
         Else
             _dateRangeSelection.SiteList = _siteListSelection.SelectedSitesGarviDexList
-            _dateRangeSelection.ShowPeriodSel = True
+            _dateRangeSelection.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
         End If
 
     End Sub

@@ -154,6 +154,7 @@ Public Class frmRGSales
 
     ''' <summary>
     ''' With more than one site only a date range can be chosen. Otherwise the period list is shown
+    ''' (except at a payroll bureau in a centralised setup, which picks dates only, as in LoadSteps)
     ''' and fed the selected sites. The early exit leaves SiteList as it was.
     ''' </summary>
     Public Sub SiteGridChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -162,7 +163,7 @@ Public Class frmRGSales
             frmDates.ShowDateSel = True
             Exit Sub
         End If
-        frmDates.ShowPeriodSel = True
+        frmDates.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
         frmDates.SiteList = frmSiteList.SelectedSitesGarviDexList
 
     End Sub

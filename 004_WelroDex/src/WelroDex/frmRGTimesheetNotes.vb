@@ -105,11 +105,11 @@ Public Class frmRGTimesheetNotes
 
     ''' <summary>
     ''' SiteSelect(False) is used as the selected site count. The period list is only offered when
-    ''' exactly one site is chosen.
+    ''' exactly one site is chosen, and never at a payroll bureau in a centralised setup (LoadSteps).
     ''' </summary>
     Public Sub LoadPeriod()
         If SiteSelect(False) = 1 Then
-            PeriodSelect.ShowPeriodSel = True
+            PeriodSelect.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
             PeriodSelect.SiteList = SiteSelect.SelectedSitesGarviDexList
 
             If Me.chkIncludeIncompleteTS.Checked Then
