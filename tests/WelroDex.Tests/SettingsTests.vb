@@ -298,6 +298,20 @@ Public Class SettingsTests
         Assert.Equal(entries(False) + 1, entries(True))
     End Sub
 
+    ''' <summary>The sales settings' department links load with departments in use for site-level sales but none set up yet: no default department, no linked department selected.</summary>
+    <Fact>
+    Public Sub SalesDepartmentLinksLoadWithNoDepartmentsYet()
+        _comodFiles.Depts = New clDepartments With {.Use = True}
+        _comodFiles.SiteSettings = New clSiteSettings With {.SiteLevelSalesByDepartment = True}
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        Using f As New frmSalesSettings
+            Member(f, "LoadDepartmentsOrCostCentres")
+            Assert.True(String.IsNullOrEmpty(_comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC))
+            Assert.Equal(-1, DirectCast(Member(f, "cmbDepttoLink"), ComboBox).SelectedIndex)
+        End Using
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>A right the logged-in user lacks at the session's site is refused; an admin has all; another site gives none.</summary>

@@ -123,20 +123,19 @@ Partial Public Class frmSalesSettings
         End With
 
         ' When no default is set, or reading it throws, the first entry of the list becomes the
-        ' default. An empty list makes the index throw, and inside the Catch that exception is not
-        ' handled here.
+        ' default. An empty list makes the index throw; the Catch then leaves no default.
         Try   'the setup If there is no default link to UNIT+DEPT
             If String.IsNullOrEmpty(_comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC) Then
                 _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC = DeptOrCCList()(0)
             End If
 
         Catch ex As Exception
-            _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC = DeptOrCCList()(0)
+            _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC = DeptOrCCList().FirstOrDefault()
         End Try
 
         SetComboSelectedItem(GetDefaultDeptCombo(Me), _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC)
-        ' On a combo with no items this assignment throws.
-        GetDeptToLinkComboBox(Me).SelectedIndex = 0
+        ' A combo with no items, as when no unit is linked yet, is left with no selection.
+        GetDeptToLinkComboBox(Me).SelectedIndex = If(GetDeptToLinkComboBox(Me).Items.Count = 0, -1, 0)
     End Sub
 
 
