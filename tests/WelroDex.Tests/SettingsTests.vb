@@ -312,6 +312,23 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    ''' <summary>A department with a linked till is listed by its name in the sales settings' department links, and becomes the default when none was set.</summary>
+    <Fact>
+    Public Sub SalesDepartmentLinksListALinkedDepartmentByName()
+        _comodFiles.Depts = New clDepartments With {.Use = True}
+        _comodFiles.Depts.Add("Kitchen", "K1", "", 1, 0)
+        _comodFiles.SiteSettings = New clSiteSettings With {.SiteLevelSalesByDepartment = True}
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.GlobalSettings = New clGlobalSettings
+        _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.AddUnitToDept_Or_CC("Kitchen", "Till 1")
+        Using f As New frmSalesSettings
+            Member(f, "LoadDepartmentsOrCostCentres")
+            Dim linked = DirectCast(Member(f, "cmbDepttoLink"), ComboBox)
+            Assert.Equal({"Kitchen", "Kitchen"}, {linked.Text, _comodFiles.GlobalSettings.POSInterfaceSettings.PosUnitDepartmentMapping.DefDeptorCC})
+            Assert.Equal("Kitchen", linked.SelectedValue)
+        End Using
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>A right the logged-in user lacks at the session's site is refused; an admin has all; another site gives none.</summary>

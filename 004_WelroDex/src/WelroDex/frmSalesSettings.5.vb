@@ -117,8 +117,8 @@ Partial Public Class frmSalesSettings
             ' The data source is cleared first, so the new DisplayMember and ValueMember are
             ' applied to the new source rather than to the old binding.
             .DataSource = Nothing
-            .DisplayMember = "Name"
-            .ValueMember = "Name"
+            .DisplayMember = "Department Name"
+            .ValueMember = "Department Name"
             .DataSource = _comodFiles.GlobalSettings.POSInterfaceSettings.CurrentLinkedDepts()
         End With
 

@@ -107,8 +107,8 @@ Partial Public Class frmSalesSettings
 
     ' The linked departments show and return their names, as the default link combo does.
     Private Shared Sub BindUnitstoCombo(ByVal combo As ComboBox, ByVal linkedDepts As DataTable)
-        combo.DisplayMember = "Name"
-        combo.ValueMember = "Name"
+        combo.DisplayMember = "Department Name"
+        combo.ValueMember = "Department Name"
         combo.DataSource = linkedDepts
     End Sub
 End Class
