@@ -329,6 +329,27 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    ''' <summary>Ticking the remote address option on the payroll connection window stores the address shown as MYOB's remote address and leaves the user ID as it was.</summary>
+    <Fact>
+    Public Sub MyobRemoteAddressOptionKeepsTheUserId()
+        Dim g As New clGlobalSettings
+        g.MYOB.UserID = "ann"
+        Dim saved = _comodFiles.GarviDex
+        _comodFiles.GarviDex = Nothing ' the window then skips its format setup, which reads the location options
+        Try
+            Using f As New frmSettingsDB(False, modEnums.enmPayrollFormat.MYOB, g)
+                f.mMappings = g
+                GetType(frmSettingsDB).GetField("IsInitializing", All).SetValue(f, True)
+                f.chkMYOBIP(True) = True
+                f.txtMYOBIP.Text = "10.0.0.5"
+                Member(f, "LoadMyobUserId")
+            End Using
+        Finally
+            _comodFiles.GarviDex = saved
+        End Try
+        Assert.Equal({"ann", "10.0.0.5"}, {g.MYOB.UserID, g.MYOB.RemoteIPAddress})
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>A right the logged-in user lacks at the session's site is refused; an admin has all; another site gives none.</summary>

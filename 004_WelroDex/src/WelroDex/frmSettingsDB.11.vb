@@ -91,7 +91,7 @@ Partial Public Class frmSettingsDB
     Private Sub LoadMyobUserId(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Update MYOB settings object if one has been created
         If IsInitializing AndAlso mMappings IsNot Nothing Then
-            mMappings.MYOB.UserID = If(CType(GetMyobIpGroup(Me), uctGroupCheck)(False), Me.txtMYOBIP.Text, "")
+            mMappings.MYOB.RemoteIPAddress = If(CType(GetMyobIpGroup(Me), uctGroupCheck)(False), Me.txtMYOBIP.Text, "")
         End If
     End Sub
 
