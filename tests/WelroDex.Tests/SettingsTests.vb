@@ -350,6 +350,25 @@ Public Class SettingsTests
         Assert.Equal({"ann", "10.0.0.5"}, {g.MYOB.UserID, g.MYOB.RemoteIPAddress})
     End Sub
 
+    ''' <summary>The pay category mapping gathers the columns of the pay group it is given (the bureau passes each group of every batch), not of the group selected on screen.</summary>
+    <Fact>
+    Public Sub PayMappingGathersTheColumnsOfTheGivenGroup()
+        _comodFiles.GarviDex = New clGarviDexSettings
+        _comodFiles.Groups = New clGroups
+        Dim casual As New clGroups.clGroup With {.Name = "Casual"}
+        casual.Accruals.Add(New clGroups.clAccrual With {.Name = "Annual Leave", .AddTSCol = "AL"})
+        _comodFiles.Groups.Current.Groups.AddRange({casual, New clGroups.clGroup With {.Name = "Full Time"}})
+        _comodFiles.Groups.Current.Columns.Add(New clGroups.clColumn With {.Name = "AL"})
+        _comodFiles.CustomisedAwardBatches.Items("North") = New Core.CustomisedAwards
+        Using f As New frmSettingsDBMap(False, modEnums.enmPayrollFormat.MYOB, New clGlobalSettings, "North", Cafe)
+            f.cboPayGroup.Items.AddRange({"Casual", "Full Time"})
+            f.cboPayGroup.SelectedIndex = 1
+            Dim entries = Activator.CreateInstance(GetType(List(Of )).MakeGenericType(GetType(frmSettingsDBMap).GetNestedType("ColumnEntry", All)))
+            Member(f, "AddGroupColumns", "Casual", entries)
+            Assert.Equal({"AL"}, DirectCast(entries, IEnumerable).Cast(Of Object).Select(Function(x) CStr(Member(x, "_columnName"))))
+        End Using
+    End Sub
+
     ' ---- rules ----
 
     ''' <summary>A right the logged-in user lacks at the session's site is refused; an admin has all; another site gives none.</summary>

@@ -765,7 +765,7 @@ Public Class frmSettingsDBMap
         Dim Found As Boolean
 
         PayrollGroup = _comodFiles.Groups.At(mtDate)
-        GroupIndex = PayrollGroup.IndexOfGroup(Me.cboPayGroup.Text)
+        GroupIndex = PayrollGroup.IndexOfGroup(GroupName)
         If GroupIndex = -1 Then Exit Sub
 
         ' Set only once the group is found. StoreGridMappings uses it as the pay group key for the
