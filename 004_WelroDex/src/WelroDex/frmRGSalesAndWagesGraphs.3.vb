@@ -157,8 +157,8 @@ Partial Public Class frmRGSalesAndWagesGraphs
             _dateRangeSelection.ShowPeriodSel = False
             _dateRangeSelection.ShowDateSel = True
         Else
-            _dateRangeSelection.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
             _dateRangeSelection.SiteList = _siteSelection.SelectedSitesGarviDexList
+            _dateRangeSelection.ShowPeriodSel = Not (_comodFiles.GarviDex.CentralisedPayrollBureau And _comodFiles.GarviDex.ThisLocationIsPayrollBureau)
         End If
     End Sub
 
