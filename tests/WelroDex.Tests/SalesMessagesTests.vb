@@ -231,10 +231,7 @@ Public Class SalesMessagesTests
     ''' <summary>The audit row sent to the portal marks the version as test mode only when the program runs in test mode.</summary>
     <Fact>
     Public Sub AuditRowIsMarkedTestModeOnlyInTestMode()
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        Dim port = FreePort()
         Using portal As New Net.HttpListener
             portal.Prefixes.Add("http://127.0.0.1:" & port & "/")
             portal.Start()

@@ -25,15 +25,20 @@ Module TestSupport
         Throw New MissingMemberException(o.GetType.Name, name)
     End Function
 
+    ''' <summary>A port of 127.0.0.1 that is free now.</summary>
+    Friend Function FreePort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+    End Function
+
     ''' <summary>The data folder of the stand-in that WithApi is running.</summary>
     Friend ApiData As String
 
     ''' <summary>Runs body against the vendor API stand-in (stubs/ApiServer) on a free port with empty data, signed in as the cafe's key.</summary>
     Friend Sub WithApi(body As Action(Of Core))
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        Dim port = FreePort()
         Dim root = IO.Path.GetDirectoryName(GetType(TestSupport).Assembly.Location)
         Do Until IO.File.Exists(IO.Path.Combine(root, "stubs/ApiServer/start.sh"))
             root = IO.Path.GetDirectoryName(root)
